@@ -1,0 +1,9 @@
+/// <summary>
+/// Describes a metadata type, its identifier and a factory for fresh persistable instances.
+/// </summary>
+internal interface IMetaDataImpl
+{
+    System.Type MetaDataType { get; }
+    int Id { get; set; }
+    SysaVo.ChartFX.Base.IPersistable NewMetaDataImpl { get; }
+}

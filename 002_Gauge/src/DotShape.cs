@@ -1,0 +1,22 @@
+using System.Drawing;
+
+internal sealed class DotShape : ElementBase
+{
+	private readonly Color color;
+
+	private readonly float crossWidth;
+
+	private readonly PointF location;
+
+	public DotShape(PointF location, float crossWidth, Color color)
+	{
+		this.location = location;
+		this.crossWidth = crossWidth;
+		this.color = color;
+	}
+
+	protected override void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics)
+	{
+		GaugeHeaderSerializer.b(graphics, this.location, this.crossWidth, this.color);
+	}
+}

@@ -1,0 +1,295 @@
+using ChartFX.WinForms.Gauge.HitDetection;
+using ChartFX.WinForms.Gauge.VectorialEngine;
+using SysaVo.ChartFX.Base;
+using System;
+using System.Collections;
+using System.Drawing;
+using System.Drawing.Drawing2D;
+
+/// <summary>
+/// Draws one model's shapes through its own view transform, colouring them by mask group, and holds
+/// pre-transformed copies of the shape paths for mask queries.
+/// </summary>
+internal class MaskedElement : ElementBase, IMaskable
+{
+	private ChartFX.WinForms.Gauge.Primitives.IColorable color;
+
+	private MaskState maskState;
+
+	private MaskedPath[] paths;
+
+	private Clipper clipper;
+
+	private ViewTransform viewTransform;
+
+	private ElementModel model;
+
+	private PathHitTarget[] children;
+
+	public MaskedElement(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color, ElementModel containerSizeInfo, Orientation2 nInnerState)
+		: this(target, color, containerSizeInfo, nInnerState, Alignment.a)
+	{
+	}
+
+	public MaskedElement(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color, ElementModel containerSizeInfo)
+		: this(target, color, containerSizeInfo, Orientation2.a)
+	{
+	}
+
+	public MaskedElement(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color, ElementModel containerSizeInfo, Orientation2 nInnerState, Alignment useAiInnerBorders)
+		: base(target)
+	{
+		this.color = color;
+		this.model = containerSizeInfo;
+		this.maskState = containerSizeInfo.h();
+		this.viewTransform = new ViewTransform(containerSizeInfo, nInnerState, useAiInnerBorders);
+		ArrayList arrayLists = new ArrayList();
+		bool flag = this.model.d();
+		for (int i = 0; i < this.model.k().Count; i++)
+		{
+			Shape item = this.model.k().a(i);
+			// When the model flag is set, special-effect shapes and shapes with no mask type are
+			// left out of the cached paths.
+			if (flag && ((item.f() & MaskTypes.SpecialEffects) != 0 || item.f() == 0))
+			{
+				continue;
+			}
+			// Cloned before transforming so the model's own shape path stays in model coordinates.
+			GraphicsPath graphicsPath = (GraphicsPath)item.h().Clone();
+			graphicsPath.Transform(this.ViewTransform().Transform());
+			arrayLists.Add(new MaskedPath(graphicsPath, item));
+		}
+		this.paths = (MaskedPath[])arrayLists.ToArray(typeof(MaskedPath));
+		this.AttachChildren();
+	}
+
+	public void SetMask(MaskTypes mType, bool bValue)
+	{
+		this.maskState.b(mType, bValue);
+	}
+
+	void IMaskable.a(MaskTypes mType, bool bValue)
+	{
+		this.SetMask(mType, bValue);
+	}
+
+	public void ApplyMask(MaskTypes mType, bool bValue)
+	{
+		this.maskState.b(mType, bValue);
+	}
+
+	void IMaskable.b(MaskTypes mType, bool bValue)
+	{
+		this.ApplyMask(mType, bValue);
+	}
+
+	private void AttachChildren()
+	{
+		this.children = this.model.c();
+		PathHitTarget[] hitTargets = this.children;
+		for (int i = 0; i < hitTargets.Length; i++)
+		{
+			hitTargets[i].SetTarget(this.l());
+		}
+	}
+
+	public ViewTransform ViewTransform()
+	{
+		return this.viewTransform;
+	}
+
+	public Clipper GetClipper()
+	{
+		return this.clipper;
+	}
+
+	/// <summary>
+	/// Takes ownership of the new clipper and disposes the previous one, so a clipper must not be
+	/// shared between elements.
+	/// </summary>
+	public void SetClipper(Clipper coordsConverter)
+	{
+		if (this.clipper != null)
+		{
+			this.clipper.Dispose();
+		}
+		this.clipper = coordsConverter;
+	}
+
+	public MaskState GetMaskState()
+	{
+		return this.maskState;
+	}
+
+	public override PathHitTarget[] Children()
+	{
+		return this.children;
+	}
+
+	public override System.Drawing.Drawing2D.GraphicsPath BuildOutline()
+	{
+		MaskTypes maskType = MaskTypes.Shadow;
+		// The outline follows shadow shapes when any exist, otherwise the colour shapes.
+		if (this.GetMaskState().a(MaskTypes.Shadow) == 0)
+		{
+			maskType = MaskTypes.Color;
+		}
+		System.Drawing.Drawing2D.GraphicsPath graphicsPath = new System.Drawing.Drawing2D.GraphicsPath();
+		foreach (Shape shape in this.model.k())
+		{
+			Mask item = this.GetMaskState().a(shape);
+			if (item == null)
+			{
+				continue;
+			}
+			if ((item.g() & maskType) != 0 && item.i())
+			{
+				graphicsPath.AddPath(shape.h(), false);
+			}
+		}
+		graphicsPath.Transform(this.ViewTransform().Transform());
+		return graphicsPath;
+	}
+
+	/// <summary>
+	/// Disposes the view transform, clipper, children and cached paths; the element must not be
+	/// drawn afterwards.
+	/// </summary>
+	public override void Release()
+	{
+		this.viewTransform.Dispose();
+		if (this.clipper != null)
+		{
+			this.clipper.Dispose();
+		}
+		if (this.children != null)
+		{
+			PathHitTarget[] hitTargets = this.children;
+			for (int i = 0; i < hitTargets.Length; i++)
+			{
+				hitTargets[i].Dispose();
+			}
+		}
+		MaskedPath[] maskedPaths = this.paths;
+		for (int j = 0; j < maskedPaths.Length; j++)
+		{
+			maskedPaths[j].Dispose();
+		}
+		base.Dispose();
+	}
+
+	public System.Drawing.Drawing2D.GraphicsPath[] GetMaskPaths(MaskTypes mType)
+	{
+		return this.CollectMaskPaths(mType, false, true);
+	}
+
+	private System.Drawing.Drawing2D.GraphicsPath[] CollectMaskPaths(MaskTypes mType, bool bSkipTypeCheck, bool bSkipVisibleCheck)
+	{
+		// With an empty mask state every cached path is returned, whatever type or visibility was
+		// asked for.
+		if (this.GetMaskState().a() == 0)
+		{
+			bSkipTypeCheck = true;
+			bSkipVisibleCheck = true;
+		}
+		ArrayList arrayLists = new ArrayList();
+		MaskedPath[] maskedPaths = this.paths;
+		for (int i = 0; i < maskedPaths.Length; i++)
+		{
+			MaskedPath entry = maskedPaths[i];
+			Mask item = this.GetMaskState().a(entry.Element());
+			if (!bSkipVisibleCheck && !item.i())
+			{
+				continue;
+			}
+			if (!bSkipTypeCheck && (entry.Element().f() & mType) == 0)
+			{
+				continue;
+			}
+			// The cached path itself is returned, not a copy; callers must not dispose or
+			// transform it.
+			arrayLists.Add(entry.Path());
+		}
+		return (System.Drawing.Drawing2D.GraphicsPath[])arrayLists.ToArray(typeof(System.Drawing.Drawing2D.GraphicsPath));
+	}
+
+	public override System.Drawing.Drawing2D.GraphicsPath[] GetVisiblePaths()
+	{
+		return this.CollectMaskPaths(MaskTypes.None, true, false);
+	}
+
+	private void ApplyColor(Mask[] masks, System.Drawing.Color appliedColor)
+	{
+		for (int i = 0; i < masks.Length; i++)
+		{
+			Mask vectorialLayerMask = masks[i];
+			vectorialLayerMask.a(appliedColor);
+			// The element's transparency is applied only to masks for which this returns false.
+			if (!vectorialLayerMask.b())
+			{
+				vectorialLayerMask.a(this.color.AlphaTransparency);
+			}
+		}
+	}
+
+	protected override void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics)
+	{
+		GraphicsState state = graphics.Save();
+		System.Drawing.Drawing2D.Matrix matrix = graphics.Transform;
+		// Prepend makes model coordinates pass through the view transform first, then the
+		// surface's current transform.
+		matrix.Multiply(this.ViewTransform().Transform(), MatrixOrder.Prepend);
+		graphics.Transform = matrix;
+		if (this.color is IColorMap)
+		{
+			IColorMap colorModel = (IColorMap)this.color;
+			for (int i = 0; i < colorModel.b().Length; i++)
+			{
+				Mask[] vectorialLayerMask = this.GetMaskState().b(colorModel.b()[i]);
+				this.ApplyColor(vectorialLayerMask, colorModel.a()[i]);
+			}
+		}
+		else
+		{
+			this.ApplyColor(this.GetMaskState().b(MaskTypes.Color), this.color.AppliedColor);
+		}
+
+		if (this.clipper != null)
+		{
+			this.model.a(graphics, this.GetMaskState(), this.clipper);
+		}
+		else
+		{
+			this.model.a(graphics, this.GetMaskState());
+		}
+		graphics.Restore(state);
+	}
+
+	private class MaskedPath : IDisposable
+	{
+		private GraphicsPath path;
+
+		private Shape element;
+
+		public MaskedPath(GraphicsPath precalculatedMask, Shape source)
+		{
+			this.path = precalculatedMask;
+			this.element = source;
+		}
+
+		public GraphicsPath Path()
+		{
+			return this.path;
+		}
+
+		public Shape Element()
+		{
+			return this.element;
+		}
+
+		public void Dispose()
+		{
+			this.path.Dispose();
+		}
+	}
+}

@@ -1,0 +1,136 @@
+using ChartFX.WinForms.Gauge.Customization;
+using ChartFX.WinForms.Gauge.VectorialEngine;
+using System;
+using System.Drawing;
+using System.Drawing.Drawing2D;
+
+internal class OutlineBuilder
+{
+	private IRegion costente;
+
+	private MetaDataComposite composite;
+
+	public OutlineBuilder(MetaDataComposite visual, IRegion parameters)
+	{
+		this.composite = visual;
+		this.costente = parameters;
+	}
+
+	/// <summary>
+	/// Builds one path from the BorderClipping mask of every MaskedElement in a layout laid out
+	/// with the outline inset applied; other node kinds are skipped. Returns an empty path when no
+	/// MaskedElement is present.
+	/// </summary>
+	public GraphicsPath BuildClippedPath(float valorSpessore, DigitalUpdateEventArgs tipo)
+	{
+		LayoutContainer container = new LayoutContainer(null, null, this.composite, new OutlineBuilder.ScaledGeometry(valorSpessore, this.costente));
+		container.a(false);
+		((IPathNode)container).a(tipo);
+		GraphicsPath graphicsPath = new GraphicsPath();
+		foreach (IPathNode layer in container.d())
+		{
+			if (!(layer is MaskedElement))
+			{
+				continue;
+			}
+			MaskedElement vectorialLayer = (MaskedElement)layer;
+			GraphicsPath[] masks = vectorialLayer.GetMaskPaths(MaskTypes.BorderClipping);
+			// Each masked layer must carry exactly one BorderClipping mask; zero or several throws
+			// rather than guessing which outline to use.
+			if (masks.Length != 1)
+			{
+				throw new InvalidOperationException(string.Format("The image needs to have one and only BorderClipping mask. Current Count: {0}", masks.Length));
+			}
+			GraphicsPath graphicsPath1 = null;
+			// In this clip mode the outline becomes a plain rectangle: the clip bounds intersected
+			// with the mask bounds. If they do not overlap the rectangle is empty.
+			if (vectorialLayer.s() != null && vectorialLayer.s().b() == ClipMode.a)
+			{
+				RectangleF bounds = vectorialLayer.s().a().GetBounds();
+				RectangleF rectangleF = masks[0].GetBounds();
+				bounds.Intersect(rectangleF);
+				graphicsPath1 = new GraphicsPath();
+				graphicsPath1.AddRectangle(bounds);
+			}
+			else
+			{
+				graphicsPath1 = masks[0];
+			}
+			// Cloned so the transform below never alters the mask path the layer still owns.
+			GraphicsPath graphicsPath2 = (GraphicsPath)graphicsPath1.Clone();
+			System.Drawing.Drawing2D.Matrix matrix = new System.Drawing.Drawing2D.Matrix();
+			((IPathNode)vectorialLayer).a(matrix);
+			graphicsPath2.Transform(matrix);
+			// Passing false keeps each layer's outline as its own figure instead of joining it to
+			// the previous one.
+			graphicsPath.AddPath(graphicsPath2, false);
+		}
+		return graphicsPath;
+	}
+
+	/// <summary>
+	/// Wraps a region and shrinks it by a fraction of its width; every other member passes straight
+	/// through to the wrapped region.
+	/// </summary>
+	private class ScaledGeometry : IRegion
+	{
+		private float factor;
+
+		private IRegion inner;
+
+		/// <summary>
+		/// Example: width 100 and factor 0.1 give an inset of 10.
+		/// </summary>
+		private float Inset()
+		{
+			return this.inner.a() * this.factor;
+		}
+
+		float IRegion.a()
+		{
+			// Both sides are inset, so width 100 with inset 10 becomes 80.
+			return this.inner.a() - this.Inset() * 2f;
+		}
+
+		float IRegion.c()
+		{
+			return this.inner.c() - this.Inset();
+		}
+
+		float IRegion.b()
+		{
+			return this.inner.b() + this.Inset();
+		}
+
+		bool IRegion.d()
+		{
+			return this.inner.d();
+		}
+
+		bool IRegion.e()
+		{
+			return this.inner.e();
+		}
+
+		Orientation2 IRegion.g()
+		{
+			return this.inner.g();
+		}
+
+		bool IRegion.h()
+		{
+			return this.inner.h();
+		}
+
+		FillerCoverage IRegion.f()
+		{
+			return this.inner.f();
+		}
+
+		public ScaledGeometry(float value, IRegion g)
+		{
+			this.factor = value;
+			this.inner = g;
+		}
+	}
+}

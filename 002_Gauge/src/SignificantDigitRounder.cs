@@ -1,0 +1,66 @@
+using System;
+using System.Globalization;
+
+//---------- SCALING UTILITIES ----------
+
+internal sealed class SignificantDigitRounder
+{
+	public static double RoundToSignificantDigit(double d, RoundingMode mode)
+	{
+		return RoundToSignificant(d, d, mode);
+	}
+
+	private static int CompareAbsolute(double dx, double dy, RoundingMode mode)
+	{
+		double dAbsy = Math.Abs(dy);
+		double dAbsx = Math.Abs(dx);
+
+		if (mode == RoundingMode.Inclusive && dAbsx == dAbsy)
+			return 0;
+
+		return dAbsx > dAbsy ? 1 : -1;
+	}
+
+	public static double RoundToSignificant(double d, double dMax, RoundingMode mode)
+	{
+		// dMax must be at least as far from zero as d, with the same sign; otherwise an
+		// ArgumentException is thrown.
+		if ((d > 0 && d < dMax) || (d < 0 && d > dMax))
+			throw new System.ArgumentException();
+
+		// Zero gives 0 in Inclusive mode and 100 otherwise.
+		if (d == 0)
+			return (RoundingMode.Inclusive == mode)
+				? 0
+				: 100;
+
+		int pow = DesignerUtilities.ConvertDoubleToInt(Math.Abs(d));
+
+		string str3 = string.Format(CultureInfo.InvariantCulture, "{0}", Math.Abs(d));
+		int dgt1 = 0;
+
+		// This takes the first significant digit of the invariant text, such as 4 from "0.0042".
+		foreach (char digt in str3)
+		{
+			if (digt == '0' || digt == '.')
+				continue;
+
+			dgt1 = Int32.Parse(digt.ToString(CultureInfo.InvariantCulture));
+			break;
+		}
+
+		int num6 = (pow < 0) ? pow + 1 : pow;
+
+		double num7 = Math.Pow(10.0, (double) (num6 - 2)) * 5.0;
+		double number = dgt1 * Math.Pow(10.0, (double) (num6 - 1));
+
+		// The number is rounded up in steps of half the next lower power of ten, at most twice,
+		// until it reaches dMax. In Inclusive mode it stops when the two are equal.
+		if (CompareAbsolute(number, dMax, mode) < 0)
+			number += num7;
+		if (CompareAbsolute(number, dMax, mode) < 0)
+			number += num7;
+
+		return number * Math.Sign(d);
+	}
+}

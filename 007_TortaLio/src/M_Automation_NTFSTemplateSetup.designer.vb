@@ -1,0 +1,285 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class M_Automation_NTFSTemplateSetup
+    Inherits bsForm
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.rbtnExport = New System.Windows.Forms.RadioButton
+        Me.rbtnImport = New System.Windows.Forms.RadioButton
+        Me.btnBrowse = New System.Windows.Forms.Button
+        Me.txtDefaultLoc = New DrateTix.DralaNor_TextBox
+        Me.lblLocation = New System.Windows.Forms.Label
+        Me.ProgressBar = New System.Windows.Forms.ProgressBar
+        Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog
+        Me.chkDefaultName = New System.Windows.Forms.CheckBox
+        Me.lblFileName = New System.Windows.Forms.Label
+        Me.txtFileName = New DrateTix.DralaNor_TextBox
+        Me.pnlCheckBox = New System.Windows.Forms.Panel
+        Me.chkAllowReimport = New System.Windows.Forms.CheckBox
+        Me.cboTemplate = New DrateTix.DralaNor_LookUp
+        Me.lblTemplate = New System.Windows.Forms.Label
+        Me.tabInfomation.SuspendLayout()
+        Me.tabpSummary.SuspendLayout()
+        Me.tabpDetails.SuspendLayout()
+        Me.bpnlTabPage.SuspendLayout()
+        Me.bpnlBsForm.SuspendLayout()
+        Me.pnlCheckBox.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'tabInfomation
+        '
+        Me.tabInfomation.Size = New System.Drawing.Size(557, 267)
+        '
+        'tabpSummary
+        '
+        Me.tabpSummary.Size = New System.Drawing.Size(549, 241)
+        '
+        'tabpDetails
+        '
+        Me.tabpDetails.Size = New System.Drawing.Size(549, 241)
+        '
+        'bpnlTabPage
+        '
+        Me.bpnlTabPage.Controls.Add(Me.pnlCheckBox)
+        Me.bpnlTabPage.Controls.Add(Me.lblTemplate)
+        Me.bpnlTabPage.Controls.Add(Me.cboTemplate)
+        Me.bpnlTabPage.Controls.Add(Me.txtFileName)
+        Me.bpnlTabPage.Controls.Add(Me.chkDefaultName)
+        Me.bpnlTabPage.Controls.Add(Me.lblFileName)
+        Me.bpnlTabPage.Controls.Add(Me.btnBrowse)
+        Me.bpnlTabPage.Controls.Add(Me.ProgressBar)
+        Me.bpnlTabPage.Controls.Add(Me.txtDefaultLoc)
+        Me.bpnlTabPage.Controls.Add(Me.lblLocation)
+        Me.bpnlTabPage.Controls.Add(Me.rbtnExport)
+        Me.bpnlTabPage.Controls.Add(Me.rbtnImport)
+        Me.bpnlTabPage.Size = New System.Drawing.Size(543, 235)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.rbtnImport, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.rbtnExport, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblLocation, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtDefaultLoc, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.ProgressBar, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.btnBrowse, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblFileName, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.chkDefaultName, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtFileName, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboTemplate, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblTemplate, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.pnlCheckBox, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.ShowDeleteButton = False
+        Me.tlbBsForm.ShowDownButton = False
+        Me.tlbBsForm.ShowProcessButton = True
+        Me.tlbBsForm.ShowSaveNCloseButton = False
+        Me.tlbBsForm.ShowSaveNNewButton = False
+        Me.tlbBsForm.ShowUpButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(543, 25)
+        Me.tlbBsForm.TabIndex = 12
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Size = New System.Drawing.Size(557, 267)
+        '
+        'dgvSummary
+        '
+        Me.dgvSummary.Size = New System.Drawing.Size(543, 235)
+        '
+        'rbtnExport
+        '
+        Me.rbtnExport.AutoSize = True
+        Me.rbtnExport.Location = New System.Drawing.Point(83, 33)
+        Me.rbtnExport.Name = "rbtnExport"
+        Me.rbtnExport.Size = New System.Drawing.Size(55, 17)
+        Me.rbtnExport.TabIndex = 2
+        Me.rbtnExport.Text = "Export"
+        Me.rbtnExport.UseVisualStyleBackColor = True
+        '
+        'rbtnImport
+        '
+        Me.rbtnImport.AutoSize = True
+        Me.rbtnImport.Location = New System.Drawing.Point(14, 33)
+        Me.rbtnImport.Name = "rbtnImport"
+        Me.rbtnImport.Size = New System.Drawing.Size(54, 17)
+        Me.rbtnImport.TabIndex = 1
+        Me.rbtnImport.Text = "Import"
+        Me.rbtnImport.UseVisualStyleBackColor = True
+        '
+        'btnBrowse
+        '
+        Me.btnBrowse.Location = New System.Drawing.Point(489, 55)
+        Me.btnBrowse.Name = "btnBrowse"
+        Me.btnBrowse.Size = New System.Drawing.Size(30, 23)
+        Me.btnBrowse.TabIndex = 5
+        Me.btnBrowse.Text = "..."
+        Me.btnBrowse.UseVisualStyleBackColor = True
+        '
+        'txtDefaultLoc
+        '
+        Me.txtDefaultLoc.BackColor = System.Drawing.Color.WhiteSmoke
+        Me.txtDefaultLoc.DataType = DrateTix.DralaNor_TextBox.intDataType.VarChar
+        Me.txtDefaultLoc.Enabled = False
+        Me.txtDefaultLoc.Location = New System.Drawing.Point(122, 57)
+        Me.txtDefaultLoc.Name = "txtDefaultLoc"
+        Me.txtDefaultLoc.ReadOnly = True
+        Me.txtDefaultLoc.Size = New System.Drawing.Size(360, 20)
+        Me.txtDefaultLoc.TabIndex = 4
+        '
+        'lblLocation
+        '
+        Me.lblLocation.AutoSize = True
+        Me.lblLocation.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblLocation.Location = New System.Drawing.Point(11, 58)
+        Me.lblLocation.Name = "lblLocation"
+        Me.lblLocation.Size = New System.Drawing.Size(97, 15)
+        Me.lblLocation.TabIndex = 3
+        Me.lblLocation.Text = "Default Directory"
+        '
+        'ProgressBar
+        '
+        Me.ProgressBar.Location = New System.Drawing.Point(13, 196)
+        Me.ProgressBar.Name = "ProgressBar"
+        Me.ProgressBar.Size = New System.Drawing.Size(514, 23)
+        Me.ProgressBar.TabIndex = 11
+        '
+        'OpenFileDialog
+        '
+        Me.OpenFileDialog.DefaultExt = "xls"
+        '
+        'chkDefaultName
+        '
+        Me.chkDefaultName.AutoSize = True
+        Me.chkDefaultName.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkDefaultName.Location = New System.Drawing.Point(454, 85)
+        Me.chkDefaultName.Name = "chkDefaultName"
+        Me.chkDefaultName.Size = New System.Drawing.Size(65, 19)
+        Me.chkDefaultName.TabIndex = 8
+        Me.chkDefaultName.TabStop = False
+        Me.chkDefaultName.Text = "Default"
+        Me.chkDefaultName.UseVisualStyleBackColor = True
+        '
+        'lblFileName
+        '
+        Me.lblFileName.AutoSize = True
+        Me.lblFileName.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblFileName.Location = New System.Drawing.Point(11, 88)
+        Me.lblFileName.Name = "lblFileName"
+        Me.lblFileName.Size = New System.Drawing.Size(64, 15)
+        Me.lblFileName.TabIndex = 6
+        Me.lblFileName.Text = "File Name"
+        '
+        'txtFileName
+        '
+        Me.txtFileName.DataType = DrateTix.DralaNor_TextBox.intDataType.VarChar
+        Me.txtFileName.Location = New System.Drawing.Point(122, 85)
+        Me.txtFileName.Name = "txtFileName"
+        Me.txtFileName.Size = New System.Drawing.Size(326, 20)
+        Me.txtFileName.TabIndex = 7
+        '
+        'pnlCheckBox
+        '
+        Me.pnlCheckBox.BackColor = System.Drawing.Color.Transparent
+        Me.pnlCheckBox.Controls.Add(Me.chkAllowReimport)
+        Me.pnlCheckBox.Location = New System.Drawing.Point(6, 83)
+        Me.pnlCheckBox.Name = "pnlCheckBox"
+        Me.pnlCheckBox.Size = New System.Drawing.Size(533, 100)
+        Me.pnlCheckBox.TabIndex = 10
+        '
+        'chkAllowReimport
+        '
+        Me.chkAllowReimport.AutoSize = True
+        Me.chkAllowReimport.Location = New System.Drawing.Point(8, 11)
+        Me.chkAllowReimport.Name = "chkAllowReimport"
+        Me.chkAllowReimport.Size = New System.Drawing.Size(142, 17)
+        Me.chkAllowReimport.TabIndex = 1
+        Me.chkAllowReimport.Text = "Overwrite existing record"
+        Me.chkAllowReimport.UseVisualStyleBackColor = True
+        '
+        'cboTemplate
+        '
+        Me.cboTemplate.AddFormDescription = Nothing
+        Me.cboTemplate.AddFormName = Nothing
+        Me.cboTemplate.AllowTextValidating = True
+        Me.cboTemplate.assemblyName = Nothing
+        Me.cboTemplate.BackColor = System.Drawing.Color.Transparent
+        Me.cboTemplate.ConnectionString = Nothing
+        Me.cboTemplate.DataType = DrateTix.DralaNor_LookUp.intDataType.VarChar
+        Me.cboTemplate.DecimalPoint = 0
+        Me.cboTemplate.IncludeField = Nothing
+        Me.cboTemplate.IncludeID = False
+        Me.cboTemplate.Location = New System.Drawing.Point(122, 111)
+        Me.cboTemplate.LookupDataBinding = Nothing
+        Me.cboTemplate.MaxLength = Nothing
+        Me.cboTemplate.Name = "cboTemplate"
+        Me.cboTemplate.OrderBy = Nothing
+        Me.cboTemplate.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.StoreProcedure
+        Me.cboTemplate.ReturnValue = Nothing
+        Me.cboTemplate.RowsPerPage = 0
+        Me.cboTemplate.SetQuerry = Nothing
+        Me.cboTemplate.Size = New System.Drawing.Size(326, 21)
+        Me.cboTemplate.StarRankingField = Nothing
+        Me.cboTemplate.TabIndex = 10
+        Me.cboTemplate.WhereClause = Nothing
+        '
+        'lblTemplate
+        '
+        Me.lblTemplate.AutoSize = True
+        Me.lblTemplate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblTemplate.Location = New System.Drawing.Point(11, 114)
+        Me.lblTemplate.Name = "lblTemplate"
+        Me.lblTemplate.Size = New System.Drawing.Size(96, 15)
+        Me.lblTemplate.TabIndex = 9
+        Me.lblTemplate.Text = "Template Name"
+        '
+        'M_Automation_NTFSTemplateSetup
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(557, 267)
+        Me.Name = "M_Automation_NTFSTemplateSetup"
+        Me.Text = "M_Automation_NTFSTemplateSetup"
+        Me.tabInfomation.ResumeLayout(False)
+        Me.tabpSummary.ResumeLayout(False)
+        Me.tabpDetails.ResumeLayout(False)
+        Me.bpnlTabPage.ResumeLayout(False)
+        Me.bpnlTabPage.PerformLayout()
+        Me.bpnlBsForm.ResumeLayout(False)
+        Me.pnlCheckBox.ResumeLayout(False)
+        Me.pnlCheckBox.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents rbtnExport As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnImport As System.Windows.Forms.RadioButton
+    Friend WithEvents btnBrowse As System.Windows.Forms.Button
+    Friend WithEvents txtDefaultLoc As DrateTix.DralaNor_TextBox
+    Friend WithEvents lblLocation As System.Windows.Forms.Label
+    Friend WithEvents ProgressBar As System.Windows.Forms.ProgressBar
+    Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents chkDefaultName As System.Windows.Forms.CheckBox
+    Friend WithEvents lblFileName As System.Windows.Forms.Label
+    Friend WithEvents pnlCheckBox As System.Windows.Forms.Panel
+    Friend WithEvents txtFileName As DrateTix.DralaNor_TextBox
+    Friend WithEvents chkAllowReimport As System.Windows.Forms.CheckBox
+    Friend WithEvents lblTemplate As System.Windows.Forms.Label
+    Friend WithEvents cboTemplate As DrateTix.DralaNor_LookUp
+End Class

@@ -1,0 +1,524 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Rpt_BatchNTFS_RptStatus
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Me.tabInfomation = New System.Windows.Forms.TabControl()
+        Me.tabpSummary = New System.Windows.Forms.TabPage()
+        Me.dgvSummary = New DrateTix.DralaNor_DataGridView_Ext()
+        Me.tabpDetails = New System.Windows.Forms.TabPage()
+        Me.BlendPanel1 = New VbPowerPack.BlendPanel()
+        Me.ProgressBarRpt = New System.Windows.Forms.ProgressBar()
+        Me.dgvDetails = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.cboGroup = New DrateTix.DralaNor_LookUp()
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.cboEntity = New DrateTix.DralaNor_LookUp()
+        Me.lblCompany = New System.Windows.Forms.Label()
+        Me.pnlHeaderInfo = New System.Windows.Forms.Panel()
+        Me.txtFileName = New DrateTix.DralaNor_TextBox()
+        Me.chkDefaultName = New System.Windows.Forms.CheckBox()
+        Me.lblFileName = New System.Windows.Forms.Label()
+        Me.chkShowAll = New System.Windows.Forms.CheckBox()
+        Me.ChkAll = New System.Windows.Forms.CheckBox()
+        Me.lblPeriod = New System.Windows.Forms.Label()
+        Me.cboPeriod = New DrateTix.DralaNor_LookUp()
+        Me.Label6 = New System.Windows.Forms.Label()
+        Me.lblDetailLine = New System.Windows.Forms.Label()
+        Me.btnBrowse = New System.Windows.Forms.Button()
+        Me.txtImportLocation = New DrateTix.DralaNor_TextBox()
+        Me.lblLocation = New System.Windows.Forms.Label()
+        Me.lblBatch = New System.Windows.Forms.Label()
+        Me.cboBatch = New DrateTix.DralaNor_LookUp()
+        Me.tlbBsForm = New DrateTix.DralaNor_Toolbar()
+        Me.chkAllowReimport = New System.Windows.Forms.CheckBox()
+        Me.tabInfomation.SuspendLayout()
+        Me.tabpSummary.SuspendLayout()
+        Me.tabpDetails.SuspendLayout()
+        Me.BlendPanel1.SuspendLayout()
+        CType(Me.dgvDetails, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.pnlHeaderInfo.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'tabInfomation
+        '
+        Me.tabInfomation.Controls.Add(Me.tabpSummary)
+        Me.tabInfomation.Controls.Add(Me.tabpDetails)
+        Me.tabInfomation.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.tabInfomation.Location = New System.Drawing.Point(0, 0)
+        Me.tabInfomation.Name = "tabInfomation"
+        Me.tabInfomation.SelectedIndex = 0
+        Me.tabInfomation.Size = New System.Drawing.Size(984, 547)
+        Me.tabInfomation.TabIndex = 4
+        '
+        'tabpSummary
+        '
+        Me.tabpSummary.Controls.Add(Me.dgvSummary)
+        Me.tabpSummary.Location = New System.Drawing.Point(4, 22)
+        Me.tabpSummary.Name = "tabpSummary"
+        Me.tabpSummary.Padding = New System.Windows.Forms.Padding(3)
+        Me.tabpSummary.Size = New System.Drawing.Size(976, 521)
+        Me.tabpSummary.TabIndex = 0
+        Me.tabpSummary.Text = "Summary"
+        Me.tabpSummary.UseVisualStyleBackColor = True
+        '
+        'dgvSummary
+        '
+        Me.dgvSummary.AddFormDescription = "Base Form"
+        Me.dgvSummary.AddFormName = "Base Form"
+        Me.dgvSummary.BackColor = System.Drawing.SystemColors.Control
+        Me.dgvSummary.DGVRowSelectionColor = System.Drawing.Color.RoyalBlue
+        Me.dgvSummary.DGVTitle = "Base Form"
+        Me.dgvSummary.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.dgvSummary.Location = New System.Drawing.Point(3, 3)
+        Me.dgvSummary.Name = "dgvSummary"
+        Me.dgvSummary.Size = New System.Drawing.Size(970, 515)
+        Me.dgvSummary.TabIndex = 0
+        '
+        'tabpDetails
+        '
+        Me.tabpDetails.Controls.Add(Me.BlendPanel1)
+        Me.tabpDetails.Location = New System.Drawing.Point(4, 22)
+        Me.tabpDetails.Name = "tabpDetails"
+        Me.tabpDetails.Padding = New System.Windows.Forms.Padding(3)
+        Me.tabpDetails.Size = New System.Drawing.Size(976, 521)
+        Me.tabpDetails.TabIndex = 1
+        Me.tabpDetails.Text = "Details"
+        Me.tabpDetails.UseVisualStyleBackColor = True
+        '
+        'BlendPanel1
+        '
+        Me.BlendPanel1.Blend = New VbPowerPack.BlendFill(VbPowerPack.BlendStyle.Vertical, System.Drawing.SystemColors.InactiveCaption, System.Drawing.SystemColors.Window)
+        Me.BlendPanel1.Controls.Add(Me.ProgressBarRpt)
+        Me.BlendPanel1.Controls.Add(Me.dgvDetails)
+        Me.BlendPanel1.Controls.Add(Me.cboGroup)
+        Me.BlendPanel1.Controls.Add(Me.Label2)
+        Me.BlendPanel1.Controls.Add(Me.cboEntity)
+        Me.BlendPanel1.Controls.Add(Me.lblCompany)
+        Me.BlendPanel1.Controls.Add(Me.pnlHeaderInfo)
+        Me.BlendPanel1.Controls.Add(Me.tlbBsForm)
+        Me.BlendPanel1.Location = New System.Drawing.Point(3, 3)
+        Me.BlendPanel1.Name = "BlendPanel1"
+        Me.BlendPanel1.Size = New System.Drawing.Size(970, 515)
+        Me.BlendPanel1.TabIndex = 9
+        '
+        'ProgressBarRpt
+        '
+        Me.ProgressBarRpt.Location = New System.Drawing.Point(5, 478)
+        Me.ProgressBarRpt.Name = "ProgressBarRpt"
+        Me.ProgressBarRpt.Size = New System.Drawing.Size(960, 23)
+        Me.ProgressBarRpt.TabIndex = 17
+        '
+        'dgvDetails
+        '
+        Me.dgvDetails.AllowUserToAddRows = False
+        Me.dgvDetails.AllowUserToDeleteRows = False
+        Me.dgvDetails.AllowUserToResizeColumns = False
+        Me.dgvDetails.AllowUserToResizeRows = False
+        Me.dgvDetails.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.dgvDetails.BackgroundColor = System.Drawing.Color.White
+        Me.dgvDetails.CellBorderStyle = System.Windows.Forms.DataGridViewCellBorderStyle.Raised
+        Me.dgvDetails.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvDetails.DataGridContextMenu = False
+        Me.dgvDetails.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnEnter
+        Me.dgvDetails.Location = New System.Drawing.Point(5, 137)
+        Me.dgvDetails.MultiSelect = False
+        Me.dgvDetails.Name = "dgvDetails"
+        DataGridViewCellStyle1.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle1.BackColor = System.Drawing.Color.LightSteelBlue
+        DataGridViewCellStyle1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle1.ForeColor = System.Drawing.SystemColors.WindowText
+        DataGridViewCellStyle1.SelectionBackColor = System.Drawing.Color.LightSteelBlue
+        DataGridViewCellStyle1.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgvDetails.RowHeadersDefaultCellStyle = DataGridViewCellStyle1
+        Me.dgvDetails.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
+        Me.dgvDetails.Size = New System.Drawing.Size(950, 335)
+        Me.dgvDetails.TabIndex = 16
+        Me.dgvDetails.Visible = False
+        '
+        'cboGroup
+        '
+        Me.cboGroup.AddFormDescription = Nothing
+        Me.cboGroup.AddFormName = Nothing
+        Me.cboGroup.AllowTextValidating = True
+        Me.cboGroup.assemblyName = Nothing
+        Me.cboGroup.BackColor = System.Drawing.Color.Transparent
+        Me.cboGroup.ConnectionString = Nothing
+        Me.cboGroup.DataType = DrateTix.DralaNor_LookUp.intDataType.S
+        Me.cboGroup.DecimalPoint = 0
+        Me.cboGroup.IncludeField = Nothing
+        Me.cboGroup.IncludeID = False
+        Me.cboGroup.Location = New System.Drawing.Point(145, 230)
+        Me.cboGroup.LookupDataBinding = Nothing
+        Me.cboGroup.MaxLength = Nothing
+        Me.cboGroup.Name = "cboGroup"
+        Me.cboGroup.OrderBy = Nothing
+        Me.cboGroup.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Normal
+        Me.cboGroup.ReturnValue = Nothing
+        Me.cboGroup.RowsPerPage = 0
+        Me.cboGroup.SetQuerry = Nothing
+        Me.cboGroup.Size = New System.Drawing.Size(117, 21)
+        Me.cboGroup.StarRankingField = Nothing
+        Me.cboGroup.TabIndex = 234
+        Me.cboGroup.WhereClause = Nothing
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label2.Location = New System.Drawing.Point(85, 232)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(41, 15)
+        Me.Label2.TabIndex = 235
+        Me.Label2.Text = "Group"
+        '
+        'cboEntity
+        '
+        Me.cboEntity.AddFormDescription = Nothing
+        Me.cboEntity.AddFormName = Nothing
+        Me.cboEntity.AllowTextValidating = True
+        Me.cboEntity.assemblyName = Nothing
+        Me.cboEntity.BackColor = System.Drawing.Color.Transparent
+        Me.cboEntity.ConnectionString = Nothing
+        Me.cboEntity.DataType = DrateTix.DralaNor_LookUp.intDataType.S
+        Me.cboEntity.DecimalPoint = 0
+        Me.cboEntity.IncludeField = Nothing
+        Me.cboEntity.IncludeID = False
+        Me.cboEntity.Location = New System.Drawing.Point(145, 206)
+        Me.cboEntity.LookupDataBinding = Nothing
+        Me.cboEntity.MaxLength = Nothing
+        Me.cboEntity.Name = "cboEntity"
+        Me.cboEntity.OrderBy = Nothing
+        Me.cboEntity.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Normal
+        Me.cboEntity.ReturnValue = Nothing
+        Me.cboEntity.RowsPerPage = 0
+        Me.cboEntity.SetQuerry = Nothing
+        Me.cboEntity.Size = New System.Drawing.Size(117, 21)
+        Me.cboEntity.StarRankingField = Nothing
+        Me.cboEntity.TabIndex = 232
+        Me.cboEntity.WhereClause = Nothing
+        '
+        'lblCompany
+        '
+        Me.lblCompany.AutoSize = True
+        Me.lblCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblCompany.Location = New System.Drawing.Point(85, 206)
+        Me.lblCompany.Name = "lblCompany"
+        Me.lblCompany.Size = New System.Drawing.Size(59, 15)
+        Me.lblCompany.TabIndex = 233
+        Me.lblCompany.Text = "Company"
+        '
+        'pnlHeaderInfo
+        '
+        Me.pnlHeaderInfo.BackColor = System.Drawing.Color.Transparent
+        Me.pnlHeaderInfo.Controls.Add(Me.chkAllowReimport)
+        Me.pnlHeaderInfo.Controls.Add(Me.txtFileName)
+        Me.pnlHeaderInfo.Controls.Add(Me.chkDefaultName)
+        Me.pnlHeaderInfo.Controls.Add(Me.lblFileName)
+        Me.pnlHeaderInfo.Controls.Add(Me.chkShowAll)
+        Me.pnlHeaderInfo.Controls.Add(Me.ChkAll)
+        Me.pnlHeaderInfo.Controls.Add(Me.lblPeriod)
+        Me.pnlHeaderInfo.Controls.Add(Me.cboPeriod)
+        Me.pnlHeaderInfo.Controls.Add(Me.Label6)
+        Me.pnlHeaderInfo.Controls.Add(Me.lblDetailLine)
+        Me.pnlHeaderInfo.Controls.Add(Me.btnBrowse)
+        Me.pnlHeaderInfo.Controls.Add(Me.txtImportLocation)
+        Me.pnlHeaderInfo.Controls.Add(Me.lblLocation)
+        Me.pnlHeaderInfo.Controls.Add(Me.lblBatch)
+        Me.pnlHeaderInfo.Controls.Add(Me.cboBatch)
+        Me.pnlHeaderInfo.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pnlHeaderInfo.Location = New System.Drawing.Point(0, 25)
+        Me.pnlHeaderInfo.Name = "pnlHeaderInfo"
+        Me.pnlHeaderInfo.Size = New System.Drawing.Size(970, 106)
+        Me.pnlHeaderInfo.TabIndex = 231
+        '
+        'txtFileName
+        '
+        Me.txtFileName.DataType = DrateTix.DralaNor_TextBox.intDataType.Normal
+        Me.txtFileName.Location = New System.Drawing.Point(135, 59)
+        Me.txtFileName.Name = "txtFileName"
+        Me.txtFileName.Size = New System.Drawing.Size(326, 20)
+        Me.txtFileName.TabIndex = 7
+        '
+        'chkDefaultName
+        '
+        Me.chkDefaultName.AutoSize = True
+        Me.chkDefaultName.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkDefaultName.Location = New System.Drawing.Point(467, 61)
+        Me.chkDefaultName.Name = "chkDefaultName"
+        Me.chkDefaultName.Size = New System.Drawing.Size(65, 19)
+        Me.chkDefaultName.TabIndex = 8
+        Me.chkDefaultName.TabStop = False
+        Me.chkDefaultName.Text = "Default"
+        Me.chkDefaultName.UseVisualStyleBackColor = True
+        '
+        'lblFileName
+        '
+        Me.lblFileName.AutoSize = True
+        Me.lblFileName.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblFileName.Location = New System.Drawing.Point(15, 63)
+        Me.lblFileName.Name = "lblFileName"
+        Me.lblFileName.Size = New System.Drawing.Size(64, 15)
+        Me.lblFileName.TabIndex = 6
+        Me.lblFileName.Text = "File Name"
+        '
+        'chkShowAll
+        '
+        Me.chkShowAll.AutoSize = True
+        Me.chkShowAll.BackColor = System.Drawing.Color.Transparent
+        Me.chkShowAll.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkShowAll.Location = New System.Drawing.Point(880, 75)
+        Me.chkShowAll.Name = "chkShowAll"
+        Me.chkShowAll.Size = New System.Drawing.Size(79, 19)
+        Me.chkShowAll.TabIndex = 13
+        Me.chkShowAll.Text = "Select All "
+        Me.chkShowAll.UseVisualStyleBackColor = False
+        '
+        'ChkAll
+        '
+        Me.ChkAll.AutoSize = True
+        Me.ChkAll.BackColor = System.Drawing.Color.Transparent
+        Me.ChkAll.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ChkAll.Location = New System.Drawing.Point(802, 75)
+        Me.ChkAll.Name = "ChkAll"
+        Me.ChkAll.Size = New System.Drawing.Size(73, 19)
+        Me.ChkAll.TabIndex = 12
+        Me.ChkAll.Text = "Show All"
+        Me.ChkAll.UseVisualStyleBackColor = False
+        '
+        'lblPeriod
+        '
+        Me.lblPeriod.AutoSize = True
+        Me.lblPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPeriod.Location = New System.Drawing.Point(597, 11)
+        Me.lblPeriod.Name = "lblPeriod"
+        Me.lblPeriod.Size = New System.Drawing.Size(43, 15)
+        Me.lblPeriod.TabIndex = 9
+        Me.lblPeriod.Text = "Period"
+        '
+        'cboPeriod
+        '
+        Me.cboPeriod.AddFormDescription = "Financial Period"
+        Me.cboPeriod.AddFormName = "M_FinancialSetup"
+        Me.cboPeriod.AllowTextValidating = True
+        Me.cboPeriod.assemblyName = "ObreRix"
+        Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.cboPeriod.ConnectionString = Nothing
+        Me.cboPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.S
+        Me.cboPeriod.DecimalPoint = 0
+        Me.cboPeriod.IncludeField = Nothing
+        Me.cboPeriod.IncludeID = False
+        Me.cboPeriod.Location = New System.Drawing.Point(718, 8)
+        Me.cboPeriod.LookupDataBinding = Nothing
+        Me.cboPeriod.MaxLength = Nothing
+        Me.cboPeriod.Name = "cboPeriod"
+        Me.cboPeriod.OrderBy = Nothing
+        Me.cboPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Details
+        Me.cboPeriod.ReturnValue = Nothing
+        Me.cboPeriod.RowsPerPage = 0
+        Me.cboPeriod.SetQuerry = Nothing
+        Me.cboPeriod.Size = New System.Drawing.Size(219, 21)
+        Me.cboPeriod.StarRankingField = Nothing
+        Me.cboPeriod.TabIndex = 10
+        Me.cboPeriod.WhereClause = Nothing
+        '
+        'Label6
+        '
+        Me.Label6.AutoSize = True
+        Me.Label6.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label6.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.Label6.Location = New System.Drawing.Point(11, 83)
+        Me.Label6.Name = "Label6"
+        Me.Label6.Size = New System.Drawing.Size(52, 15)
+        Me.Label6.TabIndex = 14
+        Me.Label6.Text = "Details"
+        '
+        'lblDetailLine
+        '
+        Me.lblDetailLine.AutoSize = True
+        Me.lblDetailLine.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblDetailLine.ForeColor = System.Drawing.Color.Gray
+        Me.lblDetailLine.Location = New System.Drawing.Point(59, 83)
+        Me.lblDetailLine.Name = "lblDetailLine"
+        Me.lblDetailLine.Size = New System.Drawing.Size(896, 15)
+        Me.lblDetailLine.TabIndex = 15
+        Me.lblDetailLine.Text = "_______________________________________________________________________________________________________________________________"
+        '
+        'btnBrowse
+        '
+        Me.btnBrowse.Location = New System.Drawing.Point(495, 33)
+        Me.btnBrowse.Name = "btnBrowse"
+        Me.btnBrowse.Size = New System.Drawing.Size(30, 23)
+        Me.btnBrowse.TabIndex = 5
+        Me.btnBrowse.Text = "..."
+        Me.btnBrowse.UseVisualStyleBackColor = True
+        '
+        'txtImportLocation
+        '
+        Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
+        Me.txtImportLocation.DataType = DrateTix.DralaNor_TextBox.intDataType.Normal
+        Me.txtImportLocation.Location = New System.Drawing.Point(135, 34)
+        Me.txtImportLocation.Name = "txtImportLocation"
+        Me.txtImportLocation.ReadOnly = True
+        Me.txtImportLocation.Size = New System.Drawing.Size(360, 20)
+        Me.txtImportLocation.TabIndex = 4
+        '
+        'lblLocation
+        '
+        Me.lblLocation.AutoSize = True
+        Me.lblLocation.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblLocation.Location = New System.Drawing.Point(15, 35)
+        Me.lblLocation.Name = "lblLocation"
+        Me.lblLocation.Size = New System.Drawing.Size(97, 15)
+        Me.lblLocation.TabIndex = 3
+        Me.lblLocation.Text = "Default Directory"
+        '
+        'lblBatch
+        '
+        Me.lblBatch.AutoSize = True
+        Me.lblBatch.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblBatch.Location = New System.Drawing.Point(15, 9)
+        Me.lblBatch.Name = "lblBatch"
+        Me.lblBatch.Size = New System.Drawing.Size(103, 15)
+        Me.lblBatch.TabIndex = 1
+        Me.lblBatch.Text = "Batch Description"
+        '
+        'cboBatch
+        '
+        Me.cboBatch.AddFormDescription = ""
+        Me.cboBatch.AddFormName = ""
+        Me.cboBatch.AllowTextValidating = False
+        Me.cboBatch.assemblyName = ""
+        Me.cboBatch.BackColor = System.Drawing.Color.Transparent
+        Me.cboBatch.ConnectionString = Nothing
+        Me.cboBatch.DataType = DrateTix.DralaNor_LookUp.intDataType.S
+        Me.cboBatch.DecimalPoint = 0
+        Me.cboBatch.IncludeField = Nothing
+        Me.cboBatch.IncludeID = False
+        Me.cboBatch.Location = New System.Drawing.Point(135, 8)
+        Me.cboBatch.LookupDataBinding = Nothing
+        Me.cboBatch.MaxLength = Nothing
+        Me.cboBatch.Name = "cboBatch"
+        Me.cboBatch.OrderBy = Nothing
+        Me.cboBatch.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Normal
+        Me.cboBatch.ReturnValue = Nothing
+        Me.cboBatch.RowsPerPage = 0
+        Me.cboBatch.SetQuerry = Nothing
+        Me.cboBatch.Size = New System.Drawing.Size(297, 21)
+        Me.cboBatch.StarRankingField = Nothing
+        Me.cboBatch.TabIndex = 2
+        Me.cboBatch.WhereClause = Nothing
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.BackColor = System.Drawing.Color.Transparent
+        Me.tlbBsForm.Dock = System.Windows.Forms.DockStyle.Top
+        Me.tlbBsForm.EnabledCloseButton = True
+        Me.tlbBsForm.EnabledCopyButton = True
+        Me.tlbBsForm.EnabledDeleteButton = True
+        Me.tlbBsForm.EnabledDownButton = True
+        Me.tlbBsForm.EnabledExportButton = True
+        Me.tlbBsForm.EnabledGenerateButton = True
+        Me.tlbBsForm.EnabledImportButton = True
+        Me.tlbBsForm.EnabledPrintButton = True
+        Me.tlbBsForm.EnabledProcessButton = True
+        Me.tlbBsForm.EnabledRecurringButton = True
+        Me.tlbBsForm.EnabledSaveNCloseButton = True
+        Me.tlbBsForm.EnabledSaveNNewButton = True
+        Me.tlbBsForm.EnabledUpButton = True
+        Me.tlbBsForm.Location = New System.Drawing.Point(0, 0)
+        Me.tlbBsForm.Name = "tlbBsForm"
+        Me.tlbBsForm.ShowCloseButton = True
+        Me.tlbBsForm.ShowCopyButton = True
+        Me.tlbBsForm.ShowDeleteButton = True
+        Me.tlbBsForm.ShowDownButton = False
+        Me.tlbBsForm.ShowExportButton = False
+        Me.tlbBsForm.ShowGenerateButton = False
+        Me.tlbBsForm.ShowImportButton = False
+        Me.tlbBsForm.ShowPrintButton = False
+        Me.tlbBsForm.ShowProcessButton = True
+        Me.tlbBsForm.ShowRecurringMenu = False
+        Me.tlbBsForm.ShowSaveNCloseButton = True
+        Me.tlbBsForm.ShowSaveNNewButton = True
+        Me.tlbBsForm.ShowUpButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(970, 25)
+        Me.tlbBsForm.TabIndex = 18
+        '
+        'chkAllowReimport
+        '
+        Me.chkAllowReimport.AutoSize = True
+        Me.chkAllowReimport.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkAllowReimport.Location = New System.Drawing.Point(802, 50)
+        Me.chkAllowReimport.Name = "chkAllowReimport"
+        Me.chkAllowReimport.Size = New System.Drawing.Size(141, 19)
+        Me.chkAllowReimport.TabIndex = 11
+        Me.chkAllowReimport.Text = "Overwrite existing file"
+        Me.chkAllowReimport.UseVisualStyleBackColor = True
+        '
+        'Rpt_BatchNTFS_RptStatus
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.SystemColors.InactiveCaption
+        Me.ClientSize = New System.Drawing.Size(984, 547)
+        Me.Controls.Add(Me.tabInfomation)
+        Me.Name = "Rpt_BatchNTFS_RptStatus"
+        Me.Text = "Rpt_BatchNTFS_RptStatus"
+        Me.tabInfomation.ResumeLayout(False)
+        Me.tabpSummary.ResumeLayout(False)
+        Me.tabpDetails.ResumeLayout(False)
+        Me.BlendPanel1.ResumeLayout(False)
+        Me.BlendPanel1.PerformLayout()
+        CType(Me.dgvDetails, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pnlHeaderInfo.ResumeLayout(False)
+        Me.pnlHeaderInfo.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Public WithEvents tabInfomation As System.Windows.Forms.TabControl
+    Public WithEvents tabpSummary As System.Windows.Forms.TabPage
+    Public WithEvents dgvSummary As DrateTix.DralaNor_DataGridView_Ext
+    Public WithEvents tabpDetails As System.Windows.Forms.TabPage
+    Friend WithEvents BlendPanel1 As VbPowerPack.BlendPanel
+    Public WithEvents tlbBsForm As DrateTix.DralaNor_Toolbar
+    Friend WithEvents pnlHeaderInfo As System.Windows.Forms.Panel
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents lblDetailLine As System.Windows.Forms.Label
+    Friend WithEvents btnBrowse As System.Windows.Forms.Button
+    Friend WithEvents txtImportLocation As DrateTix.DralaNor_TextBox
+    Friend WithEvents lblLocation As System.Windows.Forms.Label
+    Friend WithEvents lblBatch As System.Windows.Forms.Label
+    Friend WithEvents cboBatch As DrateTix.DralaNor_LookUp
+    Friend WithEvents chkShowAll As System.Windows.Forms.CheckBox
+    Friend WithEvents lblPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboPeriod As DrateTix.DralaNor_LookUp
+    Friend WithEvents dgvDetails As DrateTix.DralaNor_DataGridViewEntry
+    Friend WithEvents ChkAll As System.Windows.Forms.CheckBox
+    Friend WithEvents cboGroup As DrateTix.DralaNor_LookUp
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents cboEntity As DrateTix.DralaNor_LookUp
+    Friend WithEvents lblCompany As System.Windows.Forms.Label
+    Friend WithEvents ProgressBarRpt As System.Windows.Forms.ProgressBar
+    Friend WithEvents txtFileName As DrateTix.DralaNor_TextBox
+    Friend WithEvents chkDefaultName As System.Windows.Forms.CheckBox
+    Friend WithEvents lblFileName As System.Windows.Forms.Label
+    Friend WithEvents chkAllowReimport As System.Windows.Forms.CheckBox
+End Class

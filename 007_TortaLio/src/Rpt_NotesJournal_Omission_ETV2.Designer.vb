@@ -1,0 +1,37 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Rpt_NotesJournal_Omission_ETV2
+    Inherits Rpt_NotesJournal_ErrorTrackV2
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        bpnlBsForm.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'Rpt_NotesJournal_Omission_ErrorTrack
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.ClientSize = New System.Drawing.Size(545, 315)
+        Me.Name = "Rpt_NotesJournal_Omission_ErrorTrack"
+        Me.Text = "Notes To Financial Statement Journal Omission Error Tracking"
+        bpnlBsForm.ResumeLayout(False)
+        bpnlBsForm.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+
+End Class

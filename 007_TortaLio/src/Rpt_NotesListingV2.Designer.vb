@@ -1,0 +1,312 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Rpt_NotesListingV2
+    Inherits TortaLio.bsFormSingle
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.lblFilterOptionLine = New System.Windows.Forms.Label
+        Me.cboEntity = New DrateTix.FMerge_LookUp
+        Me.cboGroup = New DrateTix.FMerge_LookUp
+        Me.lblGroup = New System.Windows.Forms.Label
+        Me.lblEntity = New System.Windows.Forms.Label
+        Me.cboToPeriod = New DrateTix.FMerge_LookUp
+        Me.lblToPeriod = New System.Windows.Forms.Label
+        Me.lblSelectPeriod = New System.Windows.Forms.Label
+        Me.cboFromPeriod = New DrateTix.FMerge_LookUp
+        Me.lblFromPeriod = New System.Windows.Forms.Label
+        Me.lblFrom = New System.Windows.Forms.Label
+        Me.lblTo = New System.Windows.Forms.Label
+        Me.chkSaveUponClosing = New FMergeControl.FMerge_CheckBoxThm
+        Me.bpnlBsForm.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Controls.Add(Me.chkSaveUponClosing)
+        Me.bpnlBsForm.Controls.Add(Me.lblTo)
+        Me.bpnlBsForm.Controls.Add(Me.lblFrom)
+        Me.bpnlBsForm.Controls.Add(Me.cboFromPeriod)
+        Me.bpnlBsForm.Controls.Add(Me.lblFromPeriod)
+        Me.bpnlBsForm.Controls.Add(Me.lblFilterOptionLine)
+        Me.bpnlBsForm.Controls.Add(Me.cboEntity)
+        Me.bpnlBsForm.Controls.Add(Me.cboGroup)
+        Me.bpnlBsForm.Controls.Add(Me.lblGroup)
+        Me.bpnlBsForm.Controls.Add(Me.lblEntity)
+        Me.bpnlBsForm.Controls.Add(Me.cboToPeriod)
+        Me.bpnlBsForm.Controls.Add(Me.lblToPeriod)
+        Me.bpnlBsForm.Controls.Add(Me.lblSelectPeriod)
+        Me.bpnlBsForm.Size = New System.Drawing.Size(545, 246)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblSelectPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblToPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboToPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblEntity, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblGroup, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboGroup, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboEntity, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblFilterOptionLine, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblFromPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboFromPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblFrom, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblTo, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkSaveUponClosing, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.ShowExportButton = False
+        Me.tlbBsForm.ShowGenerateButton = False
+        Me.tlbBsForm.ShowImportButton = False
+        Me.tlbBsForm.ShowPrintButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(545, 25)
+        Me.tlbBsForm.TabIndex = 14
+        '
+        'lblFilterOptionLine
+        '
+        Me.lblFilterOptionLine.AutoSize = True
+        Me.lblFilterOptionLine.BackColor = System.Drawing.Color.Transparent
+        Me.lblFilterOptionLine.ForeColor = System.Drawing.Color.DarkGray
+        Me.lblFilterOptionLine.Location = New System.Drawing.Point(134, 43)
+        Me.lblFilterOptionLine.Name = "lblFilterOptionLine"
+        Me.lblFilterOptionLine.Size = New System.Drawing.Size(379, 13)
+        Me.lblFilterOptionLine.TabIndex = 2
+        Me.lblFilterOptionLine.Text = "______________________________________________________________"
+        '
+        'cboEntity
+        '
+        Me.cboEntity.AddFormDescription = Nothing
+        Me.cboEntity.AddFormName = Nothing
+        Me.cboEntity.AllowTextValidating = True
+        Me.cboEntity.assemblyName = Nothing
+        Me.cboEntity.BackColor = System.Drawing.Color.Transparent
+        Me.cboEntity.ConnectionString = Nothing
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboEntity.DecimalPoint = 0
+        Me.cboEntity.IncludeField = Nothing
+        Me.cboEntity.IncludeID = False
+        Me.cboEntity.Location = New System.Drawing.Point(159, 160)
+        Me.cboEntity.LookupDataBinding = Nothing
+        Me.cboEntity.MaxLength = Nothing
+        Me.cboEntity.Name = "cboEntity"
+        Me.cboEntity.OrderBy = Nothing
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Querry
+        Me.cboEntity.ReturnValue = Nothing
+        Me.cboEntity.RowsPerPage = 0
+        Me.cboEntity.SetQuerry = Nothing
+        Me.cboEntity.Size = New System.Drawing.Size(212, 21)
+        Me.cboEntity.StarRankingField = Nothing
+        Me.cboEntity.TabIndex = 12
+        Me.cboEntity.WhereClause = Nothing
+        '
+        'cboGroup
+        '
+        Me.cboGroup.AddFormDescription = Nothing
+        Me.cboGroup.AddFormName = Nothing
+        Me.cboGroup.AllowTextValidating = True
+        Me.cboGroup.assemblyName = Nothing
+        Me.cboGroup.BackColor = System.Drawing.Color.Transparent
+        Me.cboGroup.ConnectionString = Nothing
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboGroup.DecimalPoint = 0
+        Me.cboGroup.IncludeField = Nothing
+        Me.cboGroup.IncludeID = False
+        Me.cboGroup.Location = New System.Drawing.Point(159, 133)
+        Me.cboGroup.LookupDataBinding = Nothing
+        Me.cboGroup.MaxLength = Nothing
+        Me.cboGroup.Name = "cboGroup"
+        Me.cboGroup.OrderBy = Nothing
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Querry
+        Me.cboGroup.ReturnValue = Nothing
+        Me.cboGroup.RowsPerPage = 0
+        Me.cboGroup.SetQuerry = Nothing
+        Me.cboGroup.Size = New System.Drawing.Size(212, 21)
+        Me.cboGroup.StarRankingField = Nothing
+        Me.cboGroup.TabIndex = 10
+        Me.cboGroup.WhereClause = Nothing
+        '
+        'lblGroup
+        '
+        Me.lblGroup.AutoSize = True
+        Me.lblGroup.BackColor = System.Drawing.Color.Transparent
+        Me.lblGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblGroup.Location = New System.Drawing.Point(39, 136)
+        Me.lblGroup.Name = "lblGroup"
+        Me.lblGroup.Size = New System.Drawing.Size(41, 15)
+        Me.lblGroup.TabIndex = 9
+        Me.lblGroup.Text = "Group"
+        '
+        'lblEntity
+        '
+        Me.lblEntity.AutoSize = True
+        Me.lblEntity.BackColor = System.Drawing.Color.Transparent
+        Me.lblEntity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblEntity.Location = New System.Drawing.Point(39, 164)
+        Me.lblEntity.Name = "lblEntity"
+        Me.lblEntity.Size = New System.Drawing.Size(36, 15)
+        Me.lblEntity.TabIndex = 11
+        Me.lblEntity.Text = "Entity"
+        '
+        'cboToPeriod
+        '
+        Me.cboToPeriod.AddFormDescription = Nothing
+        Me.cboToPeriod.AddFormName = Nothing
+        Me.cboToPeriod.AllowTextValidating = True
+        Me.cboToPeriod.assemblyName = Nothing
+        Me.cboToPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.cboToPeriod.ConnectionString = Nothing
+        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboToPeriod.DecimalPoint = 0
+        Me.cboToPeriod.IncludeField = Nothing
+        Me.cboToPeriod.IncludeID = False
+        Me.cboToPeriod.Location = New System.Drawing.Point(159, 106)
+        Me.cboToPeriod.LookupDataBinding = Nothing
+        Me.cboToPeriod.MaxLength = Nothing
+        Me.cboToPeriod.Name = "cboToPeriod"
+        Me.cboToPeriod.OrderBy = Nothing
+        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LocalData
+        Me.cboToPeriod.ReturnValue = Nothing
+        Me.cboToPeriod.RowsPerPage = 0
+        Me.cboToPeriod.SetQuerry = Nothing
+        Me.cboToPeriod.Size = New System.Drawing.Size(211, 21)
+        Me.cboToPeriod.StarRankingField = Nothing
+        Me.cboToPeriod.TabIndex = 8
+        Me.cboToPeriod.WhereClause = Nothing
+        '
+        'lblToPeriod
+        '
+        Me.lblToPeriod.AutoSize = True
+        Me.lblToPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.lblToPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblToPeriod.Location = New System.Drawing.Point(56, 108)
+        Me.lblToPeriod.Name = "lblToPeriod"
+        Me.lblToPeriod.Size = New System.Drawing.Size(43, 15)
+        Me.lblToPeriod.TabIndex = 7
+        Me.lblToPeriod.Text = "Period"
+        '
+        'lblSelectPeriod
+        '
+        Me.lblSelectPeriod.AutoSize = True
+        Me.lblSelectPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.lblSelectPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
+        Me.lblSelectPeriod.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.lblSelectPeriod.Location = New System.Drawing.Point(23, 45)
+        Me.lblSelectPeriod.Name = "lblSelectPeriod"
+        Me.lblSelectPeriod.Size = New System.Drawing.Size(106, 15)
+        Me.lblSelectPeriod.TabIndex = 1
+        Me.lblSelectPeriod.Text = "Filtering Option"
+        '
+        'cboFromPeriod
+        '
+        Me.cboFromPeriod.AddFormDescription = Nothing
+        Me.cboFromPeriod.AddFormName = Nothing
+        Me.cboFromPeriod.AllowTextValidating = True
+        Me.cboFromPeriod.assemblyName = Nothing
+        Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.cboFromPeriod.ConnectionString = Nothing
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboFromPeriod.DecimalPoint = 0
+        Me.cboFromPeriod.IncludeField = Nothing
+        Me.cboFromPeriod.IncludeID = False
+        Me.cboFromPeriod.Location = New System.Drawing.Point(159, 79)
+        Me.cboFromPeriod.LookupDataBinding = Nothing
+        Me.cboFromPeriod.MaxLength = Nothing
+        Me.cboFromPeriod.Name = "cboFromPeriod"
+        Me.cboFromPeriod.OrderBy = Nothing
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LocalData
+        Me.cboFromPeriod.ReturnValue = Nothing
+        Me.cboFromPeriod.RowsPerPage = 0
+        Me.cboFromPeriod.SetQuerry = Nothing
+        Me.cboFromPeriod.Size = New System.Drawing.Size(211, 21)
+        Me.cboFromPeriod.StarRankingField = Nothing
+        Me.cboFromPeriod.TabIndex = 5
+        Me.cboFromPeriod.WhereClause = Nothing
+        '
+        'lblFromPeriod
+        '
+        Me.lblFromPeriod.AutoSize = True
+        Me.lblFromPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.lblFromPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblFromPeriod.Location = New System.Drawing.Point(71, 82)
+        Me.lblFromPeriod.Name = "lblFromPeriod"
+        Me.lblFromPeriod.Size = New System.Drawing.Size(43, 15)
+        Me.lblFromPeriod.TabIndex = 4
+        Me.lblFromPeriod.Text = "Period"
+        '
+        'lblFrom
+        '
+        Me.lblFrom.AutoSize = True
+        Me.lblFrom.BackColor = System.Drawing.Color.Transparent
+        Me.lblFrom.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblFrom.Location = New System.Drawing.Point(39, 82)
+        Me.lblFrom.Name = "lblFrom"
+        Me.lblFrom.Size = New System.Drawing.Size(36, 15)
+        Me.lblFrom.TabIndex = 3
+        Me.lblFrom.Text = "From"
+        '
+        'lblTo
+        '
+        Me.lblTo.AutoSize = True
+        Me.lblTo.BackColor = System.Drawing.Color.Transparent
+        Me.lblTo.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblTo.Location = New System.Drawing.Point(39, 108)
+        Me.lblTo.Name = "lblTo"
+        Me.lblTo.Size = New System.Drawing.Size(21, 15)
+        Me.lblTo.TabIndex = 6
+        Me.lblTo.Text = "To"
+        '
+        'chkSaveUponClosing
+        '
+        Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
+        Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
+        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.Right
+        Me.chkSaveUponClosing.Checked = False
+        Me.chkSaveUponClosing.GradientMode = FMergeControl.LinearGradientMode.Horizontal
+        Me.chkSaveUponClosing.LabelText = "[Check Box Description]"
+        Me.chkSaveUponClosing.Location = New System.Drawing.Point(0, 219)
+        Me.chkSaveUponClosing.Name = "chkSaveUponClosing"
+        Me.chkSaveUponClosing.Size = New System.Drawing.Size(164, 27)
+        Me.chkSaveUponClosing.TabIndex = 13
+        Me.chkSaveUponClosing.UseVisualStyleBackColor = False
+        '
+        'Rpt_NotesListingV2
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(545, 246)
+        Me.Name = "Rpt_NotesListingV2"
+        Me.Text = "Rpt_NotesListingV2"
+        Me.bpnlBsForm.ResumeLayout(False)
+        Me.bpnlBsForm.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents lblFilterOptionLine As System.Windows.Forms.Label
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
+    Friend WithEvents lblGroup As System.Windows.Forms.Label
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents cboToPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents lblToPeriod As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboFromPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents lblFromPeriod As System.Windows.Forms.Label
+    Friend WithEvents lblTo As System.Windows.Forms.Label
+    Friend WithEvents lblFrom As System.Windows.Forms.Label
+    Public WithEvents chkSaveUponClosing As FMergeControl.FMerge_CheckBoxThm
+End Class

@@ -1,0 +1,112 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Trx_NTFSV2_GrpJR_SaveRecurring
+    Inherits bsFormSingle
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.txtDescription = New DrateTix.FMerge_TextBox()
+        Me.lblDescription = New System.Windows.Forms.Label()
+        Me.txtCode = New DrateTix.FMerge_TextBox()
+        Me.lblCode = New System.Windows.Forms.Label()
+        Me.bpnlBsForm.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Controls.Add(Me.txtDescription)
+        Me.bpnlBsForm.Controls.Add(Me.lblDescription)
+        Me.bpnlBsForm.Controls.Add(Me.txtCode)
+        Me.bpnlBsForm.Controls.Add(Me.lblCode)
+        Me.bpnlBsForm.Size = New System.Drawing.Size(484, 164)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblCode, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.txtCode, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblDescription, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.txtDescription, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.ShowExportButton = False
+        Me.tlbBsForm.ShowGenerateButton = False
+        Me.tlbBsForm.ShowImportButton = False
+        Me.tlbBsForm.ShowPrintButton = False
+        Me.tlbBsForm.ShowProcessButton = False
+        Me.tlbBsForm.ShowSaveNCloseButton = True
+        Me.tlbBsForm.Size = New System.Drawing.Size(484, 25)
+        Me.tlbBsForm.TabIndex = 3
+        '
+        'txtDescription
+        '
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDescription.Location = New System.Drawing.Point(147, 96)
+        Me.txtDescription.MaxLength = 100
+        Me.txtDescription.Name = "txtDescription"
+        Me.txtDescription.Size = New System.Drawing.Size(280, 20)
+        Me.txtDescription.TabIndex = 2
+        '
+        'lblDescription
+        '
+        Me.lblDescription.AutoSize = True
+        Me.lblDescription.BackColor = System.Drawing.Color.Transparent
+        Me.lblDescription.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblDescription.Location = New System.Drawing.Point(12, 97)
+        Me.lblDescription.Name = "lblDescription"
+        Me.lblDescription.Size = New System.Drawing.Size(69, 15)
+        Me.lblDescription.TabIndex = 3
+        Me.lblDescription.Text = "Description"
+        '
+        'txtCode
+        '
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtCode.Location = New System.Drawing.Point(147, 56)
+        Me.txtCode.MaxLength = 20
+        Me.txtCode.Name = "txtCode"
+        Me.txtCode.Size = New System.Drawing.Size(280, 20)
+        Me.txtCode.TabIndex = 1
+        '
+        'lblCode
+        '
+        Me.lblCode.AutoSize = True
+        Me.lblCode.BackColor = System.Drawing.Color.Transparent
+        Me.lblCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblCode.Location = New System.Drawing.Point(12, 57)
+        Me.lblCode.Name = "lblCode"
+        Me.lblCode.Size = New System.Drawing.Size(91, 15)
+        Me.lblCode.TabIndex = 1
+        Me.lblCode.Text = "Template Code"
+        '
+        'Trx_NTFSV2_GrpJR_SaveRecurring
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(484, 164)
+        Me.Name = "Trx_NTFSV2_GrpJR_SaveRecurring"
+        Me.Text = "NTFS Group Data Entry Save Recurring"
+        Me.bpnlBsForm.ResumeLayout(False)
+        Me.bpnlBsForm.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents txtDescription As DrateTix.FMerge_TextBox
+    Friend WithEvents lblDescription As System.Windows.Forms.Label
+    Friend WithEvents txtCode As DrateTix.FMerge_TextBox
+    Friend WithEvents lblCode As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,391 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Trx_NTFSV2_SubGroup_Export
+    Inherits bsForm
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.btnBrowse = New System.Windows.Forms.Button
+        Me.txtDefaultLoc = New DrateTix.DralaNor_TextBox
+        Me.lblLocation = New System.Windows.Forms.Label
+        Me.chkDefaultName = New System.Windows.Forms.CheckBox
+        Me.lblFileName = New System.Windows.Forms.Label
+        Me.txtFileName = New DrateTix.DralaNor_TextBox
+        Me.lblPeriod = New System.Windows.Forms.Label
+        Me.cboPeriod = New DrateTix.DralaNor_LookUp
+        Me.cboGroup = New DrateTix.DralaNor_LookUp
+        Me.lblGroup = New System.Windows.Forms.Label
+        Me.chkTemplatePlan = New System.Windows.Forms.CheckBox
+        Me.chkAllTemplate = New System.Windows.Forms.CheckBox
+        Me.lblTemplate = New System.Windows.Forms.Label
+        Me.cboTemplate = New DrateTix.DralaNor_LookUp
+        Me.lblConversionRule = New System.Windows.Forms.Label
+        Me.cboConversionRule = New DrateTix.DralaNor_LookUp
+        Me.btnSetDefaultDir = New System.Windows.Forms.Button
+        Me.tabInfomation.SuspendLayout()
+        Me.tabpSummary.SuspendLayout()
+        Me.tabpDetails.SuspendLayout()
+        Me.bpnlTabPage.SuspendLayout()
+        Me.bpnlBsForm.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'tabInfomation
+        '
+        Me.tabInfomation.Size = New System.Drawing.Size(639, 282)
+        '
+        'tabpSummary
+        '
+        Me.tabpSummary.Size = New System.Drawing.Size(631, 256)
+        '
+        'tabpDetails
+        '
+        Me.tabpDetails.Size = New System.Drawing.Size(631, 256)
+        '
+        'bpnlTabPage
+        '
+        Me.bpnlTabPage.Controls.Add(Me.btnSetDefaultDir)
+        Me.bpnlTabPage.Controls.Add(Me.lblConversionRule)
+        Me.bpnlTabPage.Controls.Add(Me.cboConversionRule)
+        Me.bpnlTabPage.Controls.Add(Me.chkTemplatePlan)
+        Me.bpnlTabPage.Controls.Add(Me.chkAllTemplate)
+        Me.bpnlTabPage.Controls.Add(Me.lblTemplate)
+        Me.bpnlTabPage.Controls.Add(Me.cboTemplate)
+        Me.bpnlTabPage.Controls.Add(Me.cboGroup)
+        Me.bpnlTabPage.Controls.Add(Me.lblGroup)
+        Me.bpnlTabPage.Controls.Add(Me.lblPeriod)
+        Me.bpnlTabPage.Controls.Add(Me.cboPeriod)
+        Me.bpnlTabPage.Controls.Add(Me.txtFileName)
+        Me.bpnlTabPage.Controls.Add(Me.chkDefaultName)
+        Me.bpnlTabPage.Controls.Add(Me.lblFileName)
+        Me.bpnlTabPage.Controls.Add(Me.btnBrowse)
+        Me.bpnlTabPage.Controls.Add(Me.txtDefaultLoc)
+        Me.bpnlTabPage.Controls.Add(Me.lblLocation)
+        Me.bpnlTabPage.Size = New System.Drawing.Size(625, 250)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblLocation, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtDefaultLoc, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.btnBrowse, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblFileName, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.chkDefaultName, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtFileName, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboPeriod, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblPeriod, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblGroup, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboGroup, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboTemplate, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblTemplate, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.chkAllTemplate, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.chkTemplatePlan, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboConversionRule, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblConversionRule, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.btnSetDefaultDir, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.ShowDeleteButton = False
+        Me.tlbBsForm.ShowDownButton = False
+        Me.tlbBsForm.ShowProcessButton = True
+        Me.tlbBsForm.ShowSaveNCloseButton = False
+        Me.tlbBsForm.ShowSaveNNewButton = False
+        Me.tlbBsForm.ShowUpButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(625, 25)
+        Me.tlbBsForm.TabIndex = 18
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Size = New System.Drawing.Size(639, 282)
+        '
+        'dgvSummary
+        '
+        Me.dgvSummary.Size = New System.Drawing.Size(625, 250)
+        '
+        'btnBrowse
+        '
+        Me.btnBrowse.Location = New System.Drawing.Point(489, 97)
+        Me.btnBrowse.Name = "btnBrowse"
+        Me.btnBrowse.Size = New System.Drawing.Size(30, 23)
+        Me.btnBrowse.TabIndex = 7
+        Me.btnBrowse.Text = "..."
+        Me.btnBrowse.UseVisualStyleBackColor = True
+        '
+        'txtDefaultLoc
+        '
+        Me.txtDefaultLoc.BackColor = System.Drawing.Color.WhiteSmoke
+        Me.txtDefaultLoc.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtDefaultLoc.Enabled = False
+        Me.txtDefaultLoc.Location = New System.Drawing.Point(122, 98)
+        Me.txtDefaultLoc.Name = "txtDefaultLoc"
+        Me.txtDefaultLoc.ReadOnly = True
+        Me.txtDefaultLoc.Size = New System.Drawing.Size(360, 20)
+        Me.txtDefaultLoc.TabIndex = 6
+        '
+        'lblLocation
+        '
+        Me.lblLocation.AutoSize = True
+        Me.lblLocation.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblLocation.Location = New System.Drawing.Point(11, 100)
+        Me.lblLocation.Name = "lblLocation"
+        Me.lblLocation.Size = New System.Drawing.Size(97, 15)
+        Me.lblLocation.TabIndex = 5
+        Me.lblLocation.Text = "Default Directory"
+        '
+        'chkDefaultName
+        '
+        Me.chkDefaultName.AutoSize = True
+        Me.chkDefaultName.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkDefaultName.Location = New System.Drawing.Point(454, 126)
+        Me.chkDefaultName.Name = "chkDefaultName"
+        Me.chkDefaultName.Size = New System.Drawing.Size(65, 19)
+        Me.chkDefaultName.TabIndex = 11
+        Me.chkDefaultName.TabStop = False
+        Me.chkDefaultName.Text = "Default"
+        Me.chkDefaultName.UseVisualStyleBackColor = True
+        '
+        'lblFileName
+        '
+        Me.lblFileName.AutoSize = True
+        Me.lblFileName.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblFileName.Location = New System.Drawing.Point(11, 127)
+        Me.lblFileName.Name = "lblFileName"
+        Me.lblFileName.Size = New System.Drawing.Size(64, 15)
+        Me.lblFileName.TabIndex = 9
+        Me.lblFileName.Text = "File Name"
+        '
+        'txtFileName
+        '
+        Me.txtFileName.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtFileName.Location = New System.Drawing.Point(122, 124)
+        Me.txtFileName.Name = "txtFileName"
+        Me.txtFileName.Size = New System.Drawing.Size(326, 20)
+        Me.txtFileName.TabIndex = 10
+        '
+        'lblPeriod
+        '
+        Me.lblPeriod.AutoSize = True
+        Me.lblPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPeriod.Location = New System.Drawing.Point(11, 47)
+        Me.lblPeriod.Name = "lblPeriod"
+        Me.lblPeriod.Size = New System.Drawing.Size(43, 15)
+        Me.lblPeriod.TabIndex = 1
+        Me.lblPeriod.Text = "Period"
+        '
+        'cboPeriod
+        '
+        Me.cboPeriod.AddFormDescription = "Financial Period"
+        Me.cboPeriod.AddFormName = "M_FinancialSetup"
+        Me.cboPeriod.AllowTextValidating = True
+        Me.cboPeriod.assemblyName = "ObreRix"
+        Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.cboPeriod.ConnectionString = Nothing
+        Me.cboPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.String
+        Me.cboPeriod.DecimalPoint = 0
+        Me.cboPeriod.IncludeField = Nothing
+        Me.cboPeriod.IncludeID = False
+        Me.cboPeriod.Location = New System.Drawing.Point(122, 44)
+        Me.cboPeriod.LookupDataBinding = Nothing
+        Me.cboPeriod.MaxLength = Nothing
+        Me.cboPeriod.Name = "cboPeriod"
+        Me.cboPeriod.OrderBy = Nothing
+        Me.cboPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.SetQuerry
+        Me.cboPeriod.ReturnValue = Nothing
+        Me.cboPeriod.RowsPerPage = 0
+        Me.cboPeriod.SetQuerry = Nothing
+        Me.cboPeriod.Size = New System.Drawing.Size(326, 21)
+        Me.cboPeriod.StarRankingField = Nothing
+        Me.cboPeriod.TabIndex = 2
+        Me.cboPeriod.WhereClause = Nothing
+        '
+        'cboGroup
+        '
+        Me.cboGroup.AddFormDescription = Nothing
+        Me.cboGroup.AddFormName = Nothing
+        Me.cboGroup.AllowTextValidating = True
+        Me.cboGroup.assemblyName = Nothing
+        Me.cboGroup.BackColor = System.Drawing.Color.Transparent
+        Me.cboGroup.ConnectionString = Nothing
+        Me.cboGroup.DataType = DrateTix.DralaNor_LookUp.intDataType.String
+        Me.cboGroup.DecimalPoint = 0
+        Me.cboGroup.IncludeField = Nothing
+        Me.cboGroup.IncludeID = False
+        Me.cboGroup.Location = New System.Drawing.Point(122, 71)
+        Me.cboGroup.LookupDataBinding = Nothing
+        Me.cboGroup.MaxLength = Nothing
+        Me.cboGroup.Name = "cboGroup"
+        Me.cboGroup.OrderBy = Nothing
+        Me.cboGroup.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Table
+        Me.cboGroup.ReturnValue = Nothing
+        Me.cboGroup.RowsPerPage = 0
+        Me.cboGroup.SetQuerry = Nothing
+        Me.cboGroup.Size = New System.Drawing.Size(326, 21)
+        Me.cboGroup.StarRankingField = Nothing
+        Me.cboGroup.TabIndex = 4
+        Me.cboGroup.WhereClause = Nothing
+        '
+        'lblGroup
+        '
+        Me.lblGroup.AutoSize = True
+        Me.lblGroup.BackColor = System.Drawing.Color.Transparent
+        Me.lblGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblGroup.Location = New System.Drawing.Point(11, 74)
+        Me.lblGroup.Name = "lblGroup"
+        Me.lblGroup.Size = New System.Drawing.Size(41, 15)
+        Me.lblGroup.TabIndex = 3
+        Me.lblGroup.Text = "Group"
+        '
+        'chkTemplatePlan
+        '
+        Me.chkTemplatePlan.AutoSize = True
+        Me.chkTemplatePlan.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkTemplatePlan.Location = New System.Drawing.Point(435, 180)
+        Me.chkTemplatePlan.Name = "chkTemplatePlan"
+        Me.chkTemplatePlan.Size = New System.Drawing.Size(108, 19)
+        Me.chkTemplatePlan.TabIndex = 16
+        Me.chkTemplatePlan.TabStop = False
+        Me.chkTemplatePlan.Text = "Template Pack"
+        Me.chkTemplatePlan.UseVisualStyleBackColor = True
+        '
+        'chkAllTemplate
+        '
+        Me.chkAllTemplate.AutoSize = True
+        Me.chkAllTemplate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkAllTemplate.Location = New System.Drawing.Point(435, 202)
+        Me.chkAllTemplate.Name = "chkAllTemplate"
+        Me.chkAllTemplate.Size = New System.Drawing.Size(131, 19)
+        Me.chkAllTemplate.TabIndex = 17
+        Me.chkAllTemplate.TabStop = False
+        Me.chkAllTemplate.Text = "Select All Template"
+        Me.chkAllTemplate.UseVisualStyleBackColor = True
+        '
+        'lblTemplate
+        '
+        Me.lblTemplate.AutoSize = True
+        Me.lblTemplate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblTemplate.Location = New System.Drawing.Point(11, 179)
+        Me.lblTemplate.Name = "lblTemplate"
+        Me.lblTemplate.Size = New System.Drawing.Size(59, 15)
+        Me.lblTemplate.TabIndex = 14
+        Me.lblTemplate.Text = "Template"
+        '
+        'cboTemplate
+        '
+        Me.cboTemplate.AddFormDescription = ""
+        Me.cboTemplate.AddFormName = ""
+        Me.cboTemplate.AllowTextValidating = True
+        Me.cboTemplate.assemblyName = ""
+        Me.cboTemplate.BackColor = System.Drawing.Color.Transparent
+        Me.cboTemplate.ConnectionString = Nothing
+        Me.cboTemplate.DataType = DrateTix.DralaNor_LookUp.intDataType.String
+        Me.cboTemplate.DecimalPoint = 0
+        Me.cboTemplate.IncludeField = Nothing
+        Me.cboTemplate.IncludeID = False
+        Me.cboTemplate.Location = New System.Drawing.Point(122, 177)
+        Me.cboTemplate.LookupDataBinding = Nothing
+        Me.cboTemplate.MaxLength = Nothing
+        Me.cboTemplate.Name = "cboTemplate"
+        Me.cboTemplate.OrderBy = Nothing
+        Me.cboTemplate.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Table
+        Me.cboTemplate.ReturnValue = Nothing
+        Me.cboTemplate.RowsPerPage = 0
+        Me.cboTemplate.SetQuerry = Nothing
+        Me.cboTemplate.Size = New System.Drawing.Size(297, 21)
+        Me.cboTemplate.StarRankingField = Nothing
+        Me.cboTemplate.TabIndex = 15
+        Me.cboTemplate.WhereClause = Nothing
+        '
+        'lblConversionRule
+        '
+        Me.lblConversionRule.AutoSize = True
+        Me.lblConversionRule.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblConversionRule.Location = New System.Drawing.Point(11, 152)
+        Me.lblConversionRule.Name = "lblConversionRule"
+        Me.lblConversionRule.Size = New System.Drawing.Size(97, 15)
+        Me.lblConversionRule.TabIndex = 12
+        Me.lblConversionRule.Text = "Conversion Rule"
+        '
+        'cboConversionRule
+        '
+        Me.cboConversionRule.AddFormDescription = "NTFS Conversion Rule Setup"
+        Me.cboConversionRule.AddFormName = "M_NTFS_Conversion"
+        Me.cboConversionRule.AllowTextValidating = True
+        Me.cboConversionRule.assemblyName = "TortaLio"
+        Me.cboConversionRule.BackColor = System.Drawing.Color.Transparent
+        Me.cboConversionRule.ConnectionString = Nothing
+        Me.cboConversionRule.DataType = DrateTix.DralaNor_LookUp.intDataType.String
+        Me.cboConversionRule.DecimalPoint = 0
+        Me.cboConversionRule.IncludeField = Nothing
+        Me.cboConversionRule.IncludeID = False
+        Me.cboConversionRule.Location = New System.Drawing.Point(122, 150)
+        Me.cboConversionRule.LookupDataBinding = Nothing
+        Me.cboConversionRule.MaxLength = Nothing
+        Me.cboConversionRule.Name = "cboConversionRule"
+        Me.cboConversionRule.OrderBy = Nothing
+        Me.cboConversionRule.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Table
+        Me.cboConversionRule.ReturnValue = Nothing
+        Me.cboConversionRule.RowsPerPage = 0
+        Me.cboConversionRule.SetQuerry = Nothing
+        Me.cboConversionRule.Size = New System.Drawing.Size(297, 21)
+        Me.cboConversionRule.StarRankingField = Nothing
+        Me.cboConversionRule.TabIndex = 13
+        Me.cboConversionRule.WhereClause = Nothing
+        '
+        'btnSetDefaultDir
+        '
+        Me.btnSetDefaultDir.Location = New System.Drawing.Point(525, 97)
+        Me.btnSetDefaultDir.Name = "btnSetDefaultDir"
+        Me.btnSetDefaultDir.Size = New System.Drawing.Size(85, 23)
+        Me.btnSetDefaultDir.TabIndex = 8
+        Me.btnSetDefaultDir.Text = "Set As Default"
+        Me.btnSetDefaultDir.UseVisualStyleBackColor = True
+        '
+        'Trx_NTFSV2_SubGroup_Export
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(639, 282)
+        Me.Name = "Trx_NTFSV2_SubGroup_Export"
+        Me.Text = "Trx_NTFSV2_SubGroup_Export"
+        Me.tabInfomation.ResumeLayout(False)
+        Me.tabpSummary.ResumeLayout(False)
+        Me.tabpDetails.ResumeLayout(False)
+        Me.bpnlTabPage.ResumeLayout(False)
+        Me.bpnlTabPage.PerformLayout()
+        Me.bpnlBsForm.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents btnBrowse As System.Windows.Forms.Button
+    Friend WithEvents txtDefaultLoc As DrateTix.DralaNor_TextBox
+    Friend WithEvents lblLocation As System.Windows.Forms.Label
+    Friend WithEvents chkDefaultName As System.Windows.Forms.CheckBox
+    Friend WithEvents lblFileName As System.Windows.Forms.Label
+    Friend WithEvents txtFileName As DrateTix.DralaNor_TextBox
+    Friend WithEvents lblPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboPeriod As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboGroup As DrateTix.DralaNor_LookUp
+    Friend WithEvents lblGroup As System.Windows.Forms.Label
+    Public WithEvents chkTemplatePlan As System.Windows.Forms.CheckBox
+    Public WithEvents chkAllTemplate As System.Windows.Forms.CheckBox
+    Friend WithEvents lblTemplate As System.Windows.Forms.Label
+    Friend WithEvents cboTemplate As DrateTix.DralaNor_LookUp
+    Friend WithEvents lblConversionRule As System.Windows.Forms.Label
+    Friend WithEvents cboConversionRule As DrateTix.DralaNor_LookUp
+    Friend WithEvents btnSetDefaultDir As System.Windows.Forms.Button
+
+End Class

@@ -1,0 +1,57 @@
+Partial Class M_Entity
+    Inherits ObreRix.bsForm
+
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents cboBusinessSegment As System.Windows.Forms.ComboBox
+    Friend WithEvents cboCustomerAssets As System.Windows.Forms.ComboBox
+    Friend WithEvents cboCustomerLocation As System.Windows.Forms.ComboBox
+    Friend WithEvents cboDefaultBusiness As System.Windows.Forms.ComboBox
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents cboDefaultCustAssets As System.Windows.Forms.ComboBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents cboDefaultCustLoc As System.Windows.Forms.ComboBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents chkShowAllCustLoc As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowAllAsLoc As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowAllBusi As System.Windows.Forms.CheckBox
+    Friend WithEvents cboCurrency As DrateTix.FMerge_LookUp
+    Friend WithEvents lblcur As System.Windows.Forms.Label
+    Friend WithEvents lblCurrencyLine As System.Windows.Forms.Label
+    Friend WithEvents lblCurrency As System.Windows.Forms.Label
+    Friend WithEvents txtParvalue As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblParvalue As System.Windows.Forms.Label
+    Friend WithEvents txtEntityCostLine As System.Windows.Forms.Label
+    Friend WithEvents txtEntityCost As System.Windows.Forms.Label
+    Friend WithEvents txtEntityAssociateCost As System.Windows.Forms.Label
+    Friend WithEvents txtAssociateCost As DrateTix.FMerge_NumberBox
+    Friend WithEvents BpnlBg As VbPowerPack.BlendPanel
+    Friend WithEvents BlendPanel2 As VbPowerPack.BlendPanel
+    Friend WithEvents lblUltimate As System.Windows.Forms.Label
+    Friend WithEvents lblIntermediate As System.Windows.Forms.Label
+    Friend WithEvents lblImediate As System.Windows.Forms.Label
+    Friend WithEvents lblDirectShareLine As System.Windows.Forms.Label
+    Friend WithEvents lblDirectShare As System.Windows.Forms.Label
+    Friend WithEvents txtUltimateHolding As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtIntermediateHolding As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtImmediateHolding As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblUltimateSign As System.Windows.Forms.Label
+    Friend WithEvents lblIntermediateSign As System.Windows.Forms.Label
+    Friend WithEvents lblImediateSign As System.Windows.Forms.Label
+    Friend WithEvents lblTotalInvestmentCost As System.Windows.Forms.Label
+    Friend WithEvents txtTotalInvestmentCost As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtExchangeRate As DrateTix.FMerge_NumberBox
+    Friend WithEvents chkShowDetail As System.Windows.Forms.CheckBox
+    Friend WithEvents grbxCurrency As System.Windows.Forms.GroupBox
+    Friend WithEvents rbtnYTDRate As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnMovementRate As System.Windows.Forms.RadioButton
+    Friend WithEvents lblCurrConversion As System.Windows.Forms.Label
+    Friend WithEvents lblEntityTypeHeaderLine As System.Windows.Forms.Label
+    Friend WithEvents chkLockUnselectBusi As System.Windows.Forms.CheckBox
+    Friend WithEvents chkLockUnselectLoc As System.Windows.Forms.CheckBox
+    Friend WithEvents chkLockUnselectAsLoc As System.Windows.Forms.CheckBox
+    Friend WithEvents txtEntityID As DrateTix.FMerge_TextBox
+End Class

@@ -1,0 +1,266 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Rpt_InvestmentShareholdingHistory
+    Inherits ObreRix.bsFormSingle
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.cboGroup = New DrateTix.FMerge_LookUp
+        Me.lblGroup = New System.Windows.Forms.Label
+        Me.lblFromPeriod = New System.Windows.Forms.Label
+        Me.lblSelectPeriod = New System.Windows.Forms.Label
+        Me.cboFromPeriod = New DrateTix.FMerge_LookUp
+        Me.chkSaveUponClosing = New FMergeControl.FMerge_CheckBoxThm
+        Me.lblFilterOptionLine = New System.Windows.Forms.Label
+        Me.chkAllTransaction = New System.Windows.Forms.CheckBox
+        Me.cboEntity = New DrateTix.FMerge_LookUp
+        Me.lblEntity = New System.Windows.Forms.Label
+        Me.chkAllEntities = New System.Windows.Forms.CheckBox
+        Me.bpnlBsForm.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Controls.Add(Me.chkAllEntities)
+        Me.bpnlBsForm.Controls.Add(Me.cboEntity)
+        Me.bpnlBsForm.Controls.Add(Me.lblEntity)
+        Me.bpnlBsForm.Controls.Add(Me.chkAllTransaction)
+        Me.bpnlBsForm.Controls.Add(Me.lblFilterOptionLine)
+        Me.bpnlBsForm.Controls.Add(Me.chkSaveUponClosing)
+        Me.bpnlBsForm.Controls.Add(Me.cboFromPeriod)
+        Me.bpnlBsForm.Controls.Add(Me.cboGroup)
+        Me.bpnlBsForm.Controls.Add(Me.lblGroup)
+        Me.bpnlBsForm.Controls.Add(Me.lblFromPeriod)
+        Me.bpnlBsForm.Controls.Add(Me.lblSelectPeriod)
+        Me.bpnlBsForm.Size = New System.Drawing.Size(504, 242)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblSelectPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblFromPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblGroup, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboGroup, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboFromPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkSaveUponClosing, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblFilterOptionLine, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkAllTransaction, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblEntity, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboEntity, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkAllEntities, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.ShowExportButton = False
+        Me.tlbBsForm.ShowGenerateButton = False
+        Me.tlbBsForm.ShowImportButton = False
+        Me.tlbBsForm.ShowPrintButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(504, 25)
+        Me.tlbBsForm.TabIndex = 9
+        '
+        'cboGroup
+        '
+        Me.cboGroup.AddFormDescription = Nothing
+        Me.cboGroup.AddFormName = Nothing
+        Me.cboGroup.AllowTextValidating = True
+        Me.cboGroup.assemblyName = Nothing
+        Me.cboGroup.BackColor = System.Drawing.Color.Transparent
+        Me.cboGroup.ConnectionString = Nothing
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGroup.DecimalPoint = 0
+        Me.cboGroup.IncludeField = Nothing
+        Me.cboGroup.IncludeID = False
+        Me.cboGroup.Location = New System.Drawing.Point(187, 100)
+        Me.cboGroup.LookupDataBinding = Nothing
+        Me.cboGroup.MaxLength = Nothing
+        Me.cboGroup.Name = "cboGroup"
+        Me.cboGroup.OrderBy = Nothing
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NonLookupSearch
+        Me.cboGroup.ReturnValue = Nothing
+        Me.cboGroup.RowsPerPage = 0
+        Me.cboGroup.SetQuerry = Nothing
+        Me.cboGroup.Size = New System.Drawing.Size(212, 21)
+        Me.cboGroup.StarRankingField = Nothing
+        Me.cboGroup.TabIndex = 7
+        Me.cboGroup.WhereClause = Nothing
+        '
+        'lblGroup
+        '
+        Me.lblGroup.AutoSize = True
+        Me.lblGroup.BackColor = System.Drawing.Color.Transparent
+        Me.lblGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblGroup.Location = New System.Drawing.Point(45, 103)
+        Me.lblGroup.Name = "lblGroup"
+        Me.lblGroup.Size = New System.Drawing.Size(110, 15)
+        Me.lblGroup.TabIndex = 6
+        Me.lblGroup.Text = "Investing Company"
+        '
+        'lblFromPeriod
+        '
+        Me.lblFromPeriod.AutoSize = True
+        Me.lblFromPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.lblFromPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblFromPeriod.Location = New System.Drawing.Point(45, 129)
+        Me.lblFromPeriod.Name = "lblFromPeriod"
+        Me.lblFromPeriod.Size = New System.Drawing.Size(43, 15)
+        Me.lblFromPeriod.TabIndex = 8
+        Me.lblFromPeriod.Text = "Period"
+        '
+        'lblSelectPeriod
+        '
+        Me.lblSelectPeriod.AutoSize = True
+        Me.lblSelectPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.lblSelectPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
+        Me.lblSelectPeriod.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.lblSelectPeriod.Location = New System.Drawing.Point(12, 43)
+        Me.lblSelectPeriod.Name = "lblSelectPeriod"
+        Me.lblSelectPeriod.Size = New System.Drawing.Size(106, 15)
+        Me.lblSelectPeriod.TabIndex = 1
+        Me.lblSelectPeriod.Text = "Filtering Option"
+        '
+        'cboFromPeriod
+        '
+        Me.cboFromPeriod.AddFormDescription = Nothing
+        Me.cboFromPeriod.AddFormName = Nothing
+        Me.cboFromPeriod.AllowTextValidating = True
+        Me.cboFromPeriod.assemblyName = Nothing
+        Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.cboFromPeriod.ConnectionString = Nothing
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboFromPeriod.DecimalPoint = 0
+        Me.cboFromPeriod.IncludeField = Nothing
+        Me.cboFromPeriod.IncludeID = False
+        Me.cboFromPeriod.Location = New System.Drawing.Point(187, 126)
+        Me.cboFromPeriod.LookupDataBinding = Nothing
+        Me.cboFromPeriod.MaxLength = Nothing
+        Me.cboFromPeriod.Name = "cboFromPeriod"
+        Me.cboFromPeriod.OrderBy = Nothing
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookupGrid
+        Me.cboFromPeriod.ReturnValue = Nothing
+        Me.cboFromPeriod.RowsPerPage = 0
+        Me.cboFromPeriod.SetQuerry = Nothing
+        Me.cboFromPeriod.Size = New System.Drawing.Size(211, 21)
+        Me.cboFromPeriod.StarRankingField = Nothing
+        Me.cboFromPeriod.TabIndex = 9
+        Me.cboFromPeriod.WhereClause = Nothing
+        '
+        'chkSaveUponClosing
+        '
+        Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
+        Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
+        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.MiddleLeft
+        Me.chkSaveUponClosing.Checked = False
+        Me.chkSaveUponClosing.GradientMode = CType(0, FMergeControl.LinearGradientMode)
+        Me.chkSaveUponClosing.LabelText = "[Check Box Description]"
+        Me.chkSaveUponClosing.Location = New System.Drawing.Point(4, 210)
+        Me.chkSaveUponClosing.Name = "chkSaveUponClosing"
+        Me.chkSaveUponClosing.Size = New System.Drawing.Size(164, 27)
+        Me.chkSaveUponClosing.TabIndex = 8
+        Me.chkSaveUponClosing.UseVisualStyleBackColor = False
+        '
+        'lblFilterOptionLine
+        '
+        Me.lblFilterOptionLine.AutoSize = True
+        Me.lblFilterOptionLine.BackColor = System.Drawing.Color.Transparent
+        Me.lblFilterOptionLine.ForeColor = System.Drawing.Color.DarkGray
+        Me.lblFilterOptionLine.Location = New System.Drawing.Point(118, 42)
+        Me.lblFilterOptionLine.Name = "lblFilterOptionLine"
+        Me.lblFilterOptionLine.Size = New System.Drawing.Size(367, 13)
+        Me.lblFilterOptionLine.TabIndex = 2
+        Me.lblFilterOptionLine.Text = "____________________________________________________________"
+        '
+        'chkAllTransaction
+        '
+        Me.chkAllTransaction.AutoSize = True
+        Me.chkAllTransaction.BackColor = System.Drawing.Color.Transparent
+        Me.chkAllTransaction.Location = New System.Drawing.Point(187, 154)
+        Me.chkAllTransaction.Name = "chkAllTransaction"
+        Me.chkAllTransaction.Size = New System.Drawing.Size(96, 17)
+        Me.chkAllTransaction.TabIndex = 7
+        Me.chkAllTransaction.Text = "All Transaction"
+        Me.chkAllTransaction.UseVisualStyleBackColor = False
+        '
+        'cboEntity
+        '
+        Me.cboEntity.AddFormDescription = Nothing
+        Me.cboEntity.AddFormName = Nothing
+        Me.cboEntity.AllowTextValidating = True
+        Me.cboEntity.assemblyName = Nothing
+        Me.cboEntity.BackColor = System.Drawing.Color.Transparent
+        Me.cboEntity.ConnectionString = Nothing
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DecimalPoint = 0
+        Me.cboEntity.IncludeField = Nothing
+        Me.cboEntity.IncludeID = False
+        Me.cboEntity.Location = New System.Drawing.Point(186, 74)
+        Me.cboEntity.LookupDataBinding = Nothing
+        Me.cboEntity.MaxLength = Nothing
+        Me.cboEntity.Name = "cboEntity"
+        Me.cboEntity.OrderBy = Nothing
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NonLookupSearch
+        Me.cboEntity.ReturnValue = Nothing
+        Me.cboEntity.RowsPerPage = 0
+        Me.cboEntity.SetQuerry = Nothing
+        Me.cboEntity.Size = New System.Drawing.Size(212, 21)
+        Me.cboEntity.StarRankingField = Nothing
+        Me.cboEntity.TabIndex = 4
+        Me.cboEntity.WhereClause = Nothing
+        '
+        'lblEntity
+        '
+        Me.lblEntity.AutoSize = True
+        Me.lblEntity.BackColor = System.Drawing.Color.Transparent
+        Me.lblEntity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblEntity.Location = New System.Drawing.Point(45, 77)
+        Me.lblEntity.Name = "lblEntity"
+        Me.lblEntity.Size = New System.Drawing.Size(36, 15)
+        Me.lblEntity.TabIndex = 3
+        Me.lblEntity.Text = "Entity"
+        '
+        'chkAllEntities
+        '
+        Me.chkAllEntities.AutoSize = True
+        Me.chkAllEntities.BackColor = System.Drawing.Color.Transparent
+        Me.chkAllEntities.Location = New System.Drawing.Point(407, 77)
+        Me.chkAllEntities.Name = "chkAllEntities"
+        Me.chkAllEntities.Size = New System.Drawing.Size(74, 17)
+        Me.chkAllEntities.TabIndex = 5
+        Me.chkAllEntities.Text = "All Entities"
+        Me.chkAllEntities.UseVisualStyleBackColor = False
+        '
+        'Rpt_InvestmentShareholdingHistory
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.SystemColors.Control
+        Me.ClientSize = New System.Drawing.Size(504, 242)
+        Me.Name = "Rpt_InvestmentShareholdingHistory"
+        Me.Text = "Investment Shareholding History Listing"
+        Me.bpnlBsForm.ResumeLayout(False)
+        Me.bpnlBsForm.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
+    Friend WithEvents lblGroup As System.Windows.Forms.Label
+    Friend WithEvents lblFromPeriod As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboFromPeriod As DrateTix.FMerge_LookUp
+    Public WithEvents chkSaveUponClosing As FMergeControl.FMerge_CheckBoxThm
+    Friend WithEvents lblFilterOptionLine As System.Windows.Forms.Label
+    Friend WithEvents chkAllTransaction As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAllEntities As System.Windows.Forms.CheckBox
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+End Class

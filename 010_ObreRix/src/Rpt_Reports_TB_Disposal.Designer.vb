@@ -1,0 +1,191 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Rpt_Reports_TB_Disposal
+    Inherits ObreRix.bsFormSingle
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.Label8 = New System.Windows.Forms.Label()
+        Me.chkRemoveZero = New System.Windows.Forms.CheckBox()
+        Me.lblEntity = New System.Windows.Forms.Label()
+        Me.cboSelection = New DrateTix.FMerge_LookUp()
+        Me.lblSelectPeriod = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.cboEntity = New DrateTix.FMerge_LookUp()
+        Me.bpnlBsForm.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Controls.Add(Me.Label1)
+        Me.bpnlBsForm.Controls.Add(Me.cboEntity)
+        Me.bpnlBsForm.Controls.Add(Me.Label8)
+        Me.bpnlBsForm.Controls.Add(Me.chkRemoveZero)
+        Me.bpnlBsForm.Controls.Add(Me.lblEntity)
+        Me.bpnlBsForm.Controls.Add(Me.cboSelection)
+        Me.bpnlBsForm.Controls.Add(Me.lblSelectPeriod)
+        Me.bpnlBsForm.Size = New System.Drawing.Size(559, 303)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblSelectPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboSelection, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblEntity, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkRemoveZero, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.Label8, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboEntity, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.Label1, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.ShowExportButton = False
+        Me.tlbBsForm.ShowGenerateButton = False
+        Me.tlbBsForm.ShowImportButton = False
+        Me.tlbBsForm.ShowPrintButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(559, 25)
+        Me.tlbBsForm.TabIndex = 4
+        '
+        'Label8
+        '
+        Me.Label8.AutoSize = True
+        Me.Label8.BackColor = System.Drawing.Color.Transparent
+        Me.Label8.ForeColor = System.Drawing.Color.LightGray
+        Me.Label8.Location = New System.Drawing.Point(124, 48)
+        Me.Label8.Name = "Label8"
+        Me.Label8.Size = New System.Drawing.Size(403, 13)
+        Me.Label8.TabIndex = 136
+        Me.Label8.Text = "__________________________________________________________________" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10)
+        '
+        'chkRemoveZero
+        '
+        Me.chkRemoveZero.AutoSize = True
+        Me.chkRemoveZero.BackColor = System.Drawing.Color.Transparent
+        Me.chkRemoveZero.Checked = True
+        Me.chkRemoveZero.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.chkRemoveZero.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkRemoveZero.Location = New System.Drawing.Point(143, 148)
+        Me.chkRemoveZero.Name = "chkRemoveZero"
+        Me.chkRemoveZero.Size = New System.Drawing.Size(143, 19)
+        Me.chkRemoveZero.TabIndex = 3
+        Me.chkRemoveZero.TabStop = False
+        Me.chkRemoveZero.Text = "Exclude Zero Amount"
+        Me.chkRemoveZero.UseVisualStyleBackColor = False
+        Me.chkRemoveZero.Visible = False
+        '
+        'lblEntity
+        '
+        Me.lblEntity.AutoSize = True
+        Me.lblEntity.BackColor = System.Drawing.Color.Transparent
+        Me.lblEntity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblEntity.Location = New System.Drawing.Point(49, 123)
+        Me.lblEntity.Name = "lblEntity"
+        Me.lblEntity.Size = New System.Drawing.Size(58, 15)
+        Me.lblEntity.TabIndex = 135
+        Me.lblEntity.Text = "Selection"
+        '
+        'cboSelection
+        '
+        Me.cboSelection.AddFormDescription = Nothing
+        Me.cboSelection.AddFormName = Nothing
+        Me.cboSelection.AllowTextValidating = True
+        Me.cboSelection.assemblyName = Nothing
+        Me.cboSelection.BackColor = System.Drawing.Color.Transparent
+        Me.cboSelection.ConnectionString = Nothing
+        Me.cboSelection.DataType = DrateTix.FMerge_LookUp.intDataType.IsString
+        Me.cboSelection.DecimalPoint = 0
+        Me.cboSelection.IncludeField = Nothing
+        Me.cboSelection.IncludeID = False
+        Me.cboSelection.Location = New System.Drawing.Point(143, 121)
+        Me.cboSelection.LookupDataBinding = Nothing
+        Me.cboSelection.MaxLength = Nothing
+        Me.cboSelection.Name = "cboSelection"
+        Me.cboSelection.OrderBy = Nothing
+        Me.cboSelection.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.IsTable
+        Me.cboSelection.ReturnValue = Nothing
+        Me.cboSelection.RowsPerPage = 0
+        Me.cboSelection.SetQuerry = Nothing
+        Me.cboSelection.Size = New System.Drawing.Size(212, 21)
+        Me.cboSelection.StarRankingField = Nothing
+        Me.cboSelection.TabIndex = 2
+        Me.cboSelection.WhereClause = Nothing
+        '
+        'lblSelectPeriod
+        '
+        Me.lblSelectPeriod.AutoSize = True
+        Me.lblSelectPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.lblSelectPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
+        Me.lblSelectPeriod.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.lblSelectPeriod.Location = New System.Drawing.Point(12, 46)
+        Me.lblSelectPeriod.Name = "lblSelectPeriod"
+        Me.lblSelectPeriod.Size = New System.Drawing.Size(106, 15)
+        Me.lblSelectPeriod.TabIndex = 134
+        Me.lblSelectPeriod.Text = "Filtering Option"
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.BackColor = System.Drawing.Color.Transparent
+        Me.Label1.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Location = New System.Drawing.Point(49, 94)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(36, 15)
+        Me.Label1.TabIndex = 138
+        Me.Label1.Text = "Entity"
+        '
+        'cboEntity
+        '
+        Me.cboEntity.AddFormDescription = Nothing
+        Me.cboEntity.AddFormName = Nothing
+        Me.cboEntity.AllowTextValidating = True
+        Me.cboEntity.assemblyName = Nothing
+        Me.cboEntity.BackColor = System.Drawing.Color.Transparent
+        Me.cboEntity.ConnectionString = Nothing
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.IsString
+        Me.cboEntity.DecimalPoint = 0
+        Me.cboEntity.IncludeField = Nothing
+        Me.cboEntity.IncludeID = False
+        Me.cboEntity.Location = New System.Drawing.Point(143, 94)
+        Me.cboEntity.LookupDataBinding = Nothing
+        Me.cboEntity.MaxLength = Nothing
+        Me.cboEntity.Name = "cboEntity"
+        Me.cboEntity.OrderBy = Nothing
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.IsTable
+        Me.cboEntity.ReturnValue = Nothing
+        Me.cboEntity.RowsPerPage = 0
+        Me.cboEntity.SetQuerry = Nothing
+        Me.cboEntity.Size = New System.Drawing.Size(212, 21)
+        Me.cboEntity.StarRankingField = Nothing
+        Me.cboEntity.TabIndex = 1
+        Me.cboEntity.WhereClause = Nothing
+        '
+        'Rpt_Reports_TB_Disposal
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.ClientSize = New System.Drawing.Size(559, 303)
+        Me.Name = "Rpt_Reports_TB_Disposal"
+        Me.Text = "Disposal Trial Balance"
+        Me.bpnlBsForm.ResumeLayout(False)
+        Me.bpnlBsForm.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents chkRemoveZero As System.Windows.Forms.CheckBox
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents cboSelection As DrateTix.FMerge_LookUp
+    Friend WithEvents lblSelectPeriod As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+End Class

@@ -1,0 +1,51 @@
+Partial Class Trx_CashFlowStatement
+    Inherits ObreRix.bsForm
+
+    Friend WithEvents tabpCashFlowMovement As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlCashFlowMovement As VbPowerPack.BlendPanel
+    Friend WithEvents tabpTransferInOut As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlTransfer As VbPowerPack.BlendPanel
+    Friend WithEvents tabpIncomeExpenditure As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlNonCash As VbPowerPack.BlendPanel
+    Friend WithEvents tbpReconciliation As System.Windows.Forms.TabPage
+    Friend WithEvents BlendPanel4 As VbPowerPack.BlendPanel
+    Friend WithEvents tabpIncreaseDecrease As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlIncrDecr As VbPowerPack.BlendPanel
+    Public WithEvents tabCashFlowInput As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlReconciliation As VbPowerPack.BlendPanel
+    Friend WithEvents bpnlTrans As VbPowerPack.BlendPanel
+    Friend WithEvents bpnlIncomeExpenditure As VbPowerPack.BlendPanel
+    Friend WithEvents BlendPanel6 As VbPowerPack.BlendPanel
+    Friend WithEvents bpnlIncDec As VbPowerPack.BlendPanel
+    Friend WithEvents dgvCashFlowMovement As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents txtCashFlowTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblCashFlowTotal As System.Windows.Forms.Label
+    Friend WithEvents dgvTransferInOut As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents txtTransferTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblTransferTotal As System.Windows.Forms.Label
+    Friend WithEvents txtIncomeTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblIncomeTotal As System.Windows.Forms.Label
+    Friend WithEvents dgvNonCashIncome As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents txtTBBegin As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblTBBegin As System.Windows.Forms.Label
+    Friend WithEvents txtTotalBegin As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtVariance As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblVariance As System.Windows.Forms.Label
+    Friend WithEvents txtTBEndPeriod As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblTBEndPeriod As System.Windows.Forms.Label
+    Friend WithEvents txtJournalEntries As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblOpenJournalEntries As System.Windows.Forms.Label
+    Friend WithEvents btnPost As System.Windows.Forms.Button
+    Friend WithEvents lblAmount As System.Windows.Forms.Label
+    Friend WithEvents cboCashFlowHeader As DrateTix.FMerge_LookUp
+    Friend WithEvents cboTransactionDesc As DrateTix.FMerge_LookUp
+    Friend WithEvents lblCashFlowHeader As System.Windows.Forms.Label
+    Friend WithEvents lblDescription As System.Windows.Forms.Label
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
+    Friend WithEvents lblGroup As System.Windows.Forms.Label
+    Friend WithEvents cboSubCat As DrateTix.FMerge_LookUp
+    Friend WithEvents lblSubCategory As System.Windows.Forms.Label
+End Class

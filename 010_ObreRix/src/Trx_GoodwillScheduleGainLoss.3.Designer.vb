@@ -1,0 +1,57 @@
+Partial Class Trx_GoodwillScheduleGainLoss
+    Inherits ObreRix.bsForm
+
+    Friend WithEvents numWriteOffTax As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblGainLossNCIPortion As System.Windows.Forms.Label
+    Friend WithEvents lblOCISubCat As System.Windows.Forms.Label
+    Friend WithEvents cboOtherGoodwillOCISub As DrateTix.FMerge_LookUp
+    Friend WithEvents cboReserveOCISub As DrateTix.FMerge_LookUp
+    Friend WithEvents cboWriteOffOCISub As DrateTix.FMerge_LookUp
+    Friend WithEvents cboOtherGoodwill As DrateTix.FMerge_LookUp
+    Friend WithEvents numOtherGoodwill As DrateTix.FMerge_NumberBox
+    Friend WithEvents numReserve As DrateTix.FMerge_NumberBox
+    Friend WithEvents numWriteOff As DrateTix.FMerge_NumberBox
+    Friend WithEvents cboReserve As DrateTix.FMerge_LookUp
+    Friend WithEvents lblAccountCode As System.Windows.Forms.Label
+    Friend WithEvents cboWriteOff As DrateTix.FMerge_LookUp
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents lblOCIItem As System.Windows.Forms.Label
+    Friend WithEvents Label129 As System.Windows.Forms.Label
+    Friend WithEvents txtOCIItem As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtPostAcqReserveEquity As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtRemeasurement As DrateTix.FMerge_NumberBox
+    Friend WithEvents TabPiecemealGainResult As System.Windows.Forms.TabPage
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents txtPiecemealAcquisition As DrateTix.FMerge_NumberBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents txtPiecemealDisposalCompany As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtPiecemealCostofInvestment As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtPiecemealDisposalProceed As DrateTix.FMerge_NumberBox
+    Friend WithEvents pnlResultGainLoss As System.Windows.Forms.Panel
+    Friend WithEvents txtPiecemealDisposalGroup As DrateTix.FMerge_TextBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents pnlReultEquity As System.Windows.Forms.Panel
+    Friend WithEvents txtEquityResultGoodwill As DrateTix.FMerge_TextBox
+    Friend WithEvents txtAcceretion As DrateTix.FMerge_TextBox
+    Friend WithEvents Label60 As System.Windows.Forms.Label
+    Friend WithEvents Label61 As System.Windows.Forms.Label
+    Friend WithEvents txtPiecemealAmortised As DrateTix.FMerge_NumberBox
+    Friend WithEvents pnlMethod As System.Windows.Forms.Panel
+    Friend WithEvents rbtnOptionTwo As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnOptionOne As System.Windows.Forms.RadioButton
+    Friend WithEvents pnlPiecemealEquity As System.Windows.Forms.Panel
+    Friend WithEvents numGoodwillImpairmentAmt As DrateTix.FMerge_NumberBox
+    Friend WithEvents cboPiecemealGoodwill As DrateTix.FMerge_LookUp
+    Friend WithEvents lblImpairmentGoodwillAmt As System.Windows.Forms.Label
+    Friend WithEvents lblGoodwillAccount As System.Windows.Forms.Label
+    Friend WithEvents lblAddEquityAcc As System.Windows.Forms.Label
+    Friend WithEvents lblAddEquityAccLine As System.Windows.Forms.Label
+    Friend WithEvents txtGoodwillOnAcquisition As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblGoodwillAcquisition As System.Windows.Forms.Label
+    Friend WithEvents lblNote As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents txtPAcquisition As DrateTix.FMerge_NumberBox
+End Class

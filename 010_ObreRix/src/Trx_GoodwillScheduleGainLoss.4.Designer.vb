@@ -1,0 +1,53 @@
+Partial Class Trx_GoodwillScheduleGainLoss
+    Inherits bsForm
+
+    Friend WithEvents dgResult1 As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents pnlNCIPercentage As System.Windows.Forms.Panel
+    Friend WithEvents numOCIPercentage As DrateTix.FMerge_NumberBox
+    Public WithEvents lblPercentageOCI As System.Windows.Forms.Label
+    Friend WithEvents chkOCINCIManualInput As System.Windows.Forms.CheckBox
+    Friend WithEvents lblNCI As System.Windows.Forms.Label
+    Friend WithEvents numOtherGoodwillNCI As DrateTix.FMerge_NumberBox
+    Friend WithEvents numReserveNCI As DrateTix.FMerge_NumberBox
+    Friend WithEvents numWriteOffNCI As DrateTix.FMerge_NumberBox
+    Friend WithEvents TabRemainShares As System.Windows.Forms.TabPage
+    Friend WithEvents numRemainTotalGainRemeasurementAmt As DrateTix.FMerge_NumberBox
+    Friend WithEvents numRemainTotalCarryAmt As DrateTix.FMerge_NumberBox
+    Friend WithEvents numRemainPostAcqEquity As DrateTix.FMerge_NumberBox
+    Friend WithEvents numRemainGainRemeasurement As DrateTix.FMerge_NumberBox
+    Friend WithEvents numRemainImpairmentGoodwill As DrateTix.FMerge_NumberBox
+    Friend WithEvents numRemainPostAcqReserve As DrateTix.FMerge_NumberBox
+    Friend WithEvents numRemainCOI As DrateTix.FMerge_NumberBox
+    Friend WithEvents numFairValueRemain As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblRemainTotalGainRemeasurementAmt As System.Windows.Forms.Label
+    Friend WithEvents lblRemainPostAcqEquity As System.Windows.Forms.Label
+    Friend WithEvents lblRemainGainRemeasurement As System.Windows.Forms.Label
+    Friend WithEvents lblRemainImpairmentGoodwill As System.Windows.Forms.Label
+    Friend WithEvents lblRemainPostAcqReserve As System.Windows.Forms.Label
+    Friend WithEvents lblRemainCOI As System.Windows.Forms.Label
+    Friend WithEvents lblCarryingAmt As System.Windows.Forms.Label
+    Friend WithEvents lblFairValueRemain As System.Windows.Forms.Label
+    Friend WithEvents lblInvestmentAssociates As System.Windows.Forms.Label
+    Friend WithEvents cboInvestmentAssociates As DrateTix.FMerge_LookUp
+    Friend WithEvents txtRemainRsltGainRemeasurement As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblRemainRsltGainRemeasurement As System.Windows.Forms.Label
+    Friend WithEvents numOCINCITotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents numOCITaxTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents numOCIAmountTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents pnlNCIPL As System.Windows.Forms.Panel
+    Friend WithEvents cboMI_PL As DrateTix.FMerge_LookUp
+    Friend WithEvents lblMIPL As System.Windows.Forms.Label
+    Friend WithEvents lblImpairment As System.Windows.Forms.Label
+    Friend WithEvents txtEquityResultRemeasureGainLoss As DrateTix.FMerge_TextBox
+    Friend WithEvents Label122 As System.Windows.Forms.Label
+    Friend WithEvents numRemeasureGainLossAmt As DrateTix.FMerge_NumberBox
+    Friend WithEvents cboPMDispInvestmentSubsi As DrateTix.FMerge_LookUp
+    Friend WithEvents Label126 As System.Windows.Forms.Label
+    Friend WithEvents lblPMDispInvestmentSubsi As System.Windows.Forms.Label
+    Friend WithEvents RemeasurementGainLossHeader As System.Windows.Forms.Label
+    Friend WithEvents lblRemainRemeasureGainLoss As System.Windows.Forms.Label
+    Friend WithEvents cboRemainRemeasureGainLoss As DrateTix.FMerge_LookUp
+    Friend WithEvents TabREWorkings As System.Windows.Forms.TabPage
+    Friend WithEvents txtREworkingsTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtREWorkingrecyclingOCIitems As DrateTix.FMerge_NumberBox
+End Class

@@ -1,0 +1,51 @@
+Partial Class Trx_GoodwillScheduleMain
+    Inherits ObreRix.bsForm
+
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents cboType As DrateTix.FMerge_LookUp
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents dtpDate As FMergeControl.FMerge_DatePicker
+    Friend WithEvents lbldate As System.Windows.Forms.Label
+    Friend WithEvents lblPercentageSub As System.Windows.Forms.Label
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents TabDetails As FMergeControl.FMerge_TabControl
+    Friend WithEvents TabTB1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabTB2 As System.Windows.Forms.TabPage
+    Friend WithEvents TabGoodwillResult As System.Windows.Forms.TabPage
+    Friend WithEvents dgTB1 As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents dgTB2 As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents dgResult1 As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents numCostRate As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtInvestment As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtLocalInvestment As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblInvestment As System.Windows.Forms.Label
+    Friend WithEvents cboGoodwill As DrateTix.FMerge_LookUp
+    Friend WithEvents txtGoodwill As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblProcessGoodwill As System.Windows.Forms.Label
+    Friend WithEvents txtRemarks As DrateTix.FMerge_TextBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents cboPerentageShareHolding As DrateTix.FMerge_LookUp
+    Friend WithEvents ImgbtnGenerate As VbPowerPack.ImageButton
+    Friend WithEvents pnlGoodwill As System.Windows.Forms.Panel
+    Friend WithEvents pnlCostofInv As System.Windows.Forms.Panel
+    Friend WithEvents pnlMI As System.Windows.Forms.Panel
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents txtMI As DrateTix.FMerge_NumberBox
+    Friend WithEvents cboMI As DrateTix.FMerge_LookUp
+    Friend WithEvents TabMIEx As System.Windows.Forms.TabPage
+    Friend WithEvents pnlMIEx As System.Windows.Forms.Panel
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents txtMIEx As DrateTix.FMerge_NumberBox
+    Friend WithEvents cboMIEx As DrateTix.FMerge_LookUp
+    Friend WithEvents dgResult4 As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents dgResult3 As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblTB1AvrRate As System.Windows.Forms.Label
+    Friend WithEvents numTB1AvrRate As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblTB1ClosingRate As System.Windows.Forms.Label
+    Friend WithEvents numTB1ClosingRate As DrateTix.FMerge_NumberBox
+End Class

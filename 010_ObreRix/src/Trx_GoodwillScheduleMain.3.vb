@@ -1,0 +1,4 @@
+Partial Public Class Trx_GoodwillScheduleMain
+    Inherits bsForm
+
+End Class

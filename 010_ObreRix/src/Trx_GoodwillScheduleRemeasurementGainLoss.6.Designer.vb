@@ -1,0 +1,49 @@
+Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
+    Inherits ObreRix.bsForm
+
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents cboType As DrateTix.FMerge_LookUp
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents dtpDate As FMergeControl.FMerge_DatePicker
+    Friend WithEvents lbldate As System.Windows.Forms.Label
+    Friend WithEvents lblPercentageSub As System.Windows.Forms.Label
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents TabDetails As FMergeControl.FMerge_TabControl
+    Friend WithEvents TabTB1 As System.Windows.Forms.TabPage
+    Friend WithEvents dgTB1 As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents txtRemarks As DrateTix.FMerge_TextBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents TabGainResult As System.Windows.Forms.TabPage
+    Friend WithEvents cboPerentageShareHolding As DrateTix.FMerge_LookUp
+    Friend WithEvents ImgbtnGenerate As VbPowerPack.ImageButton
+    Friend WithEvents TabAccountCode As System.Windows.Forms.TabPage
+    Friend WithEvents numTB1TotalCredit As DrateTix.FMerge_NumberBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents numTB1TotalDebit As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblAggregateCode2 As System.Windows.Forms.Label
+    Friend WithEvents txtAggregateCode2 As DrateTix.FMerge_TextBox
+    Friend WithEvents TabOCIItem As System.Windows.Forms.TabPage
+    Friend WithEvents pnlOCI As System.Windows.Forms.Panel
+    Friend WithEvents pnlOCIAggregateCode As System.Windows.Forms.Panel
+    Friend WithEvents lblOCIAggregateCode As System.Windows.Forms.Label
+    Friend WithEvents txtOCIAggregateCode As DrateTix.FMerge_TextBox
+    Friend WithEvents lblTax As System.Windows.Forms.Label
+    Friend WithEvents numOtherGoodwillTax As DrateTix.FMerge_NumberBox
+    Friend WithEvents numReserveTax As DrateTix.FMerge_NumberBox
+    Friend WithEvents numWriteOffTax As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblGainLossNCIPortion As System.Windows.Forms.Label
+    Friend WithEvents lblOCISubCat As System.Windows.Forms.Label
+    Friend WithEvents cboOtherGoodwillOCISub As DrateTix.FMerge_LookUp
+    Friend WithEvents cboReserveOCISub As DrateTix.FMerge_LookUp
+    Friend WithEvents cboWriteOffOCISub As DrateTix.FMerge_LookUp
+    Friend WithEvents cboOtherGoodwill As DrateTix.FMerge_LookUp
+    Friend WithEvents numOtherGoodwill As DrateTix.FMerge_NumberBox
+    Friend WithEvents numReserve As DrateTix.FMerge_NumberBox
+    Friend WithEvents numWriteOff As DrateTix.FMerge_NumberBox
+    Friend WithEvents cboReserve As DrateTix.FMerge_LookUp
+    Friend WithEvents lblAccountCode As System.Windows.Forms.Label
+    Friend WithEvents cboWriteOff As DrateTix.FMerge_LookUp
+    Friend WithEvents pnlNCIPercentage As System.Windows.Forms.Panel
+End Class

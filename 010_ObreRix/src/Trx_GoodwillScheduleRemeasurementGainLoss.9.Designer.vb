@@ -1,0 +1,57 @@
+Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
+    Inherits bsForm
+
+    Friend WithEvents cboInvestmentSubsidiary As DrateTix.FMerge_LookUp
+    Friend WithEvents lblShareOfTax As System.Windows.Forms.Label
+    Friend WithEvents cboShareOfTax As DrateTix.FMerge_LookUp
+    Friend WithEvents lblSignRemark As System.Windows.Forms.Label
+    Friend WithEvents lblShareOfResultSign As System.Windows.Forms.Label
+    Friend WithEvents lblInvestmentSubsidiarySign As System.Windows.Forms.Label
+    Friend WithEvents lblInvestmentAssociatesSign As System.Windows.Forms.Label
+    Friend WithEvents lblGainLossDisposalSign As System.Windows.Forms.Label
+    Friend WithEvents lblTotalCurYrShareOfTax As System.Windows.Forms.Label
+    Friend WithEvents lblTotalCurYrShareOfResult As System.Windows.Forms.Label
+    Friend WithEvents lblTotalCurAmtAmount As System.Windows.Forms.Label
+    Friend WithEvents numResult2CurYrTotalCredit As DrateTix.FMerge_NumberBox
+    Friend WithEvents numResult2CurYrTotalDebit As DrateTix.FMerge_NumberBox
+    Friend WithEvents numResult2ShareofTaxCredit As DrateTix.FMerge_NumberBox
+    Friend WithEvents numResult2ShareofTaxDebit As DrateTix.FMerge_NumberBox
+    Friend WithEvents numResult2ShareofResultCredit As DrateTix.FMerge_NumberBox
+    Friend WithEvents numResult2ShareofResultDebit As DrateTix.FMerge_NumberBox
+    Friend WithEvents TabOthAccountCode As System.Windows.Forms.TabPage
+    Friend WithEvents TabOthPreSubsi As System.Windows.Forms.TabPage
+    Friend WithEvents TabOthGainResult As System.Windows.Forms.TabPage
+    Friend WithEvents lblOthInvestmentSubsidiarySign As System.Windows.Forms.Label
+    Friend WithEvents lblOthInvestmentAssociatesSign As System.Windows.Forms.Label
+    Friend WithEvents lblOthGainLossDisposalSign As System.Windows.Forms.Label
+    Friend WithEvents lblOthInvestmentSubsidiary As System.Windows.Forms.Label
+    Friend WithEvents cboOthInvestmentSubsidiary As DrateTix.FMerge_LookUp
+    Friend WithEvents lblOthInvestmentAssociates As System.Windows.Forms.Label
+    Friend WithEvents cboOthInvestmentAssociates As DrateTix.FMerge_LookUp
+    Friend WithEvents lblOthRemainSharesSelectAcc As System.Windows.Forms.Label
+    Friend WithEvents lblOthRemainSharesSelectAccLine As System.Windows.Forms.Label
+    Friend WithEvents lblOthGainLossDisposal As System.Windows.Forms.Label
+    Friend WithEvents cboOthOtherIncome As DrateTix.FMerge_LookUp
+    Friend WithEvents lblOthSelectOtherCOA As System.Windows.Forms.Label
+    Friend WithEvents lblOthSelectOtherCOALine As System.Windows.Forms.Label
+    Friend WithEvents pnlOthRemeasurementGainLossAccount As System.Windows.Forms.Panel
+    Friend WithEvents lblOthSignRemark As System.Windows.Forms.Label
+    Friend WithEvents chkOthRecognisedCompLvl As System.Windows.Forms.CheckBox
+    Friend WithEvents numOthAdjRemeasurementBeforeOCIGrp As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblOthAdjRemeasurementBeforeOCIGrp As System.Windows.Forms.Label
+    Friend WithEvents numOthRecognisedCompLvl As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblOthRecognisedCompLvl As System.Windows.Forms.Label
+    Friend WithEvents numOthRemainFVReserveCompLvl As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblOthRemainFVReserveCompLvl As System.Windows.Forms.Label
+    Friend WithEvents numOthRemainTotalRemeasurementOCI As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblOthRemainTotalRemeasurementOCI As System.Windows.Forms.Label
+    Friend WithEvents numOthRemainFVTPLCompCurYear As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblOthRemainFVTPLCompCurYear As System.Windows.Forms.Label
+    Friend WithEvents numOthRemainFVTPLCompBF As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblOthRemainFVTPLCompBF As System.Windows.Forms.Label
+    Friend WithEvents btnOthFairValueRemain As System.Windows.Forms.Button
+    Friend WithEvents numOthRemainTotalRemeasurementCompany As DrateTix.FMerge_NumberBox
+    Friend WithEvents numOthRemainCOI As DrateTix.FMerge_NumberBox
+    Friend WithEvents numOthFairValueRemain As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblOthRemainTotalRemeasurementCompany As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,42 @@
+Public Class bsChart
+    Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
+        Me.Close()
+    End Sub
+
+    Private Sub tlbBsForm_ToolBarbtnExport_Click() Handles tlbBsForm.ToolBarbtnExport_Click
+        Try
+            Dim oSaveFile As New SaveFileDialog
+
+            oSaveFile.Filter = "Bitmap (*.bmp)|*.bmp"
+            oSaveFile.FilterIndex = 1
+            ' Puts the working directory back after the dialog, so relative paths elsewhere are
+            ' not affected.
+            oSaveFile.RestoreDirectory = True
+
+            If oSaveFile.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                Chart1.Export(ChartFX.WinForms.FileFormat.Bitmap, oSaveFile.FileName)
+            End If
+
+        Catch ex As Exception
+        End Try
+    End Sub
+    Private Sub tlbBsForm_ToolBarbtnPrint_Click() Handles tlbBsForm.ToolBarbtnPrint_Click
+        Chart1.Printer.PrintPreview()
+    End Sub
+
+    Private Sub bsChart_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        Me.CenterToScreen()
+    End Sub
+
+    ''' <summary>
+    ''' Runs in Shown, not Load, so the title uses the caption the caller set before showing; Shown
+    ''' fires once per form, so only one title is added.
+    ''' </summary>
+    Private Sub bsChart_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        Dim _ChartTitle As New ChartFX.WinForms.TitleDockable
+        _ChartTitle.Font = New Font("Microsoft Sans Serif", 16, FontStyle.Bold)
+        _ChartTitle.Text = Me.Text
+        _ChartTitle.TextColor = Color.FromArgb(255, 0, 0)
+        Chart1.Titles.AddRange(New ChartFX.WinForms.TitleDockable() {_ChartTitle})
+    End Sub
+End Class

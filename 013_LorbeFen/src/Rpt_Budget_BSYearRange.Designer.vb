@@ -1,0 +1,790 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Rpt_Budget_BSYearRange
+    Inherits LorbeFen.bsFormSingle
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.lblSelectPeriod = New System.Windows.Forms.Label
+        Me.cboEntity = New DrateTix.FMerge_LookUp
+        Me.cboLevel = New DrateTix.FMerge_LookUp
+        Me.lblLevel = New System.Windows.Forms.Label
+        Me.cboGroup = New DrateTix.FMerge_LookUp
+        Me.lblGroup = New System.Windows.Forms.Label
+        Me.chkRemoveZero = New System.Windows.Forms.CheckBox
+        Me.chkShowDetail = New System.Windows.Forms.CheckBox
+        Me.lblEntity = New System.Windows.Forms.Label
+        Me.dgReportList = New DrateTix.FMerge_DataGridViewEntry(Me.components)
+        Me.lblFormatType = New System.Windows.Forms.Label
+        Me.lblSelectPeriodLine = New System.Windows.Forms.Label
+        Me.lblFormatTypeLine = New System.Windows.Forms.Label
+        Me.Fmerge_DropDownPanel = New DrateTix.Fmerge_DropDownPanel
+        Me.chkPreviousM = New System.Windows.Forms.CheckBox
+        Me.chkPercentage = New System.Windows.Forms.CheckBox
+        Me.chkPriorYear = New System.Windows.Forms.CheckBox
+        Me.cboPlan = New DrateTix.FMerge_LookUp
+        Me.lblPlan = New System.Windows.Forms.Label
+        Me.chkSaveUponClosing = New FMergeControl.FMerge_CheckBoxThm
+        Me.cboAdjustmentGroup = New DrateTix.FMerge_LookUp
+        Me.lblAdjustmentGroup = New System.Windows.Forms.Label
+        Me.chkActualEqualBudget = New System.Windows.Forms.CheckBox
+        Me.cboReportingPeriodLatestYr = New DrateTix.FMerge_LookUp
+        Me.lblReportingPeriodLatestYr = New System.Windows.Forms.Label
+        Me.cboReportingPeriod = New DrateTix.FMerge_LookUp
+        Me.lblReportingPeriod = New System.Windows.Forms.Label
+        Me.cboToYear = New DrateTix.FMerge_LookUp
+        Me.lblToYear = New System.Windows.Forms.Label
+        Me.cboFromYear = New DrateTix.FMerge_LookUp
+        Me.lblFromYear = New System.Windows.Forms.Label
+        Me.chkYearLeft = New System.Windows.Forms.CheckBox
+        Me.chkCustomDetailTotalOnly = New System.Windows.Forms.CheckBox
+        Me.cboView = New DrateTix.FMerge_LookUp
+        Me.lblView = New System.Windows.Forms.Label
+        Me.bpnlBsForm.SuspendLayout()
+        CType(Me.dgReportList, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.Fmerge_DropDownPanel.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Controls.Add(Me.cboView)
+        Me.bpnlBsForm.Controls.Add(Me.lblView)
+        Me.bpnlBsForm.Controls.Add(Me.chkCustomDetailTotalOnly)
+        Me.bpnlBsForm.Controls.Add(Me.chkYearLeft)
+        Me.bpnlBsForm.Controls.Add(Me.cboReportingPeriodLatestYr)
+        Me.bpnlBsForm.Controls.Add(Me.lblReportingPeriodLatestYr)
+        Me.bpnlBsForm.Controls.Add(Me.cboReportingPeriod)
+        Me.bpnlBsForm.Controls.Add(Me.lblReportingPeriod)
+        Me.bpnlBsForm.Controls.Add(Me.cboToYear)
+        Me.bpnlBsForm.Controls.Add(Me.lblToYear)
+        Me.bpnlBsForm.Controls.Add(Me.cboFromYear)
+        Me.bpnlBsForm.Controls.Add(Me.lblFromYear)
+        Me.bpnlBsForm.Controls.Add(Me.chkActualEqualBudget)
+        Me.bpnlBsForm.Controls.Add(Me.Fmerge_DropDownPanel)
+        Me.bpnlBsForm.Controls.Add(Me.lblAdjustmentGroup)
+        Me.bpnlBsForm.Controls.Add(Me.cboAdjustmentGroup)
+        Me.bpnlBsForm.Controls.Add(Me.chkSaveUponClosing)
+        Me.bpnlBsForm.Controls.Add(Me.cboPlan)
+        Me.bpnlBsForm.Controls.Add(Me.lblPlan)
+        Me.bpnlBsForm.Controls.Add(Me.lblFormatTypeLine)
+        Me.bpnlBsForm.Controls.Add(Me.lblSelectPeriodLine)
+        Me.bpnlBsForm.Controls.Add(Me.lblFormatType)
+        Me.bpnlBsForm.Controls.Add(Me.dgReportList)
+        Me.bpnlBsForm.Controls.Add(Me.cboEntity)
+        Me.bpnlBsForm.Controls.Add(Me.cboLevel)
+        Me.bpnlBsForm.Controls.Add(Me.lblLevel)
+        Me.bpnlBsForm.Controls.Add(Me.cboGroup)
+        Me.bpnlBsForm.Controls.Add(Me.lblGroup)
+        Me.bpnlBsForm.Controls.Add(Me.chkRemoveZero)
+        Me.bpnlBsForm.Controls.Add(Me.chkShowDetail)
+        Me.bpnlBsForm.Controls.Add(Me.lblEntity)
+        Me.bpnlBsForm.Controls.Add(Me.lblSelectPeriod)
+        Me.bpnlBsForm.Size = New System.Drawing.Size(991, 429)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblSelectPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblEntity, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkShowDetail, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkRemoveZero, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblGroup, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboGroup, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblLevel, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboLevel, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboEntity, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.dgReportList, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblFormatType, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblSelectPeriodLine, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblFormatTypeLine, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblPlan, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboPlan, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkSaveUponClosing, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboAdjustmentGroup, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblAdjustmentGroup, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.Fmerge_DropDownPanel, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkActualEqualBudget, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblFromYear, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboFromYear, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblToYear, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboToYear, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblReportingPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboReportingPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblReportingPeriodLatestYr, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboReportingPeriodLatestYr, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkYearLeft, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkCustomDetailTotalOnly, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblView, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboView, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.ShowExportButton = False
+        Me.tlbBsForm.ShowGenerateButton = False
+        Me.tlbBsForm.ShowImportButton = False
+        Me.tlbBsForm.ShowPrintButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(991, 25)
+        Me.tlbBsForm.TabIndex = 36
+        '
+        'lblSelectPeriod
+        '
+        Me.lblSelectPeriod.AutoSize = True
+        Me.lblSelectPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.lblSelectPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
+        Me.lblSelectPeriod.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.lblSelectPeriod.Location = New System.Drawing.Point(12, 33)
+        Me.lblSelectPeriod.Name = "lblSelectPeriod"
+        Me.lblSelectPeriod.Size = New System.Drawing.Size(106, 15)
+        Me.lblSelectPeriod.TabIndex = 1
+        Me.lblSelectPeriod.Text = "Filtering Option"
+        '
+        'cboEntity
+        '
+        Me.cboEntity.AddFormDescription = Nothing
+        Me.cboEntity.AddFormName = Nothing
+        Me.cboEntity.AllowTextValidating = True
+        Me.cboEntity.assemblyName = Nothing
+        Me.cboEntity.BackColor = System.Drawing.Color.Transparent
+        Me.cboEntity.ConnectionString = Nothing
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboEntity.DecimalPoint = 0
+        Me.cboEntity.IncludeField = Nothing
+        Me.cboEntity.IncludeID = False
+        Me.cboEntity.Location = New System.Drawing.Point(238, 201)
+        Me.cboEntity.LookupDataBinding = Nothing
+        Me.cboEntity.MaxLength = Nothing
+        Me.cboEntity.Name = "cboEntity"
+        Me.cboEntity.OrderBy = Nothing
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboEntity.ReturnValue = Nothing
+        Me.cboEntity.RowsPerPage = 0
+        Me.cboEntity.SetQuerry = Nothing
+        Me.cboEntity.Size = New System.Drawing.Size(212, 21)
+        Me.cboEntity.StarRankingField = Nothing
+        Me.cboEntity.TabIndex = 14
+        Me.cboEntity.WhereClause = Nothing
+        '
+        'cboLevel
+        '
+        Me.cboLevel.AddFormDescription = Nothing
+        Me.cboLevel.AddFormName = Nothing
+        Me.cboLevel.AllowTextValidating = True
+        Me.cboLevel.assemblyName = Nothing
+        Me.cboLevel.BackColor = System.Drawing.Color.Transparent
+        Me.cboLevel.ConnectionString = Nothing
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboLevel.DecimalPoint = 0
+        Me.cboLevel.IncludeField = Nothing
+        Me.cboLevel.IncludeID = False
+        Me.cboLevel.Location = New System.Drawing.Point(238, 229)
+        Me.cboLevel.LookupDataBinding = Nothing
+        Me.cboLevel.MaxLength = Nothing
+        Me.cboLevel.Name = "cboLevel"
+        Me.cboLevel.OrderBy = Nothing
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboLevel.ReturnValue = Nothing
+        Me.cboLevel.RowsPerPage = 0
+        Me.cboLevel.SetQuerry = Nothing
+        Me.cboLevel.Size = New System.Drawing.Size(212, 21)
+        Me.cboLevel.StarRankingField = Nothing
+        Me.cboLevel.TabIndex = 16
+        Me.cboLevel.WhereClause = Nothing
+        '
+        'lblLevel
+        '
+        Me.lblLevel.AutoSize = True
+        Me.lblLevel.BackColor = System.Drawing.Color.Transparent
+        Me.lblLevel.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblLevel.Location = New System.Drawing.Point(25, 232)
+        Me.lblLevel.Name = "lblLevel"
+        Me.lblLevel.Size = New System.Drawing.Size(36, 15)
+        Me.lblLevel.TabIndex = 15
+        Me.lblLevel.Text = "Level"
+        '
+        'cboGroup
+        '
+        Me.cboGroup.AddFormDescription = Nothing
+        Me.cboGroup.AddFormName = Nothing
+        Me.cboGroup.AllowTextValidating = True
+        Me.cboGroup.assemblyName = Nothing
+        Me.cboGroup.BackColor = System.Drawing.Color.Transparent
+        Me.cboGroup.ConnectionString = Nothing
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboGroup.DecimalPoint = 0
+        Me.cboGroup.IncludeField = Nothing
+        Me.cboGroup.IncludeID = False
+        Me.cboGroup.Location = New System.Drawing.Point(238, 173)
+        Me.cboGroup.LookupDataBinding = Nothing
+        Me.cboGroup.MaxLength = Nothing
+        Me.cboGroup.Name = "cboGroup"
+        Me.cboGroup.OrderBy = Nothing
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboGroup.ReturnValue = Nothing
+        Me.cboGroup.RowsPerPage = 0
+        Me.cboGroup.SetQuerry = Nothing
+        Me.cboGroup.Size = New System.Drawing.Size(212, 21)
+        Me.cboGroup.StarRankingField = Nothing
+        Me.cboGroup.TabIndex = 12
+        Me.cboGroup.WhereClause = Nothing
+        '
+        'lblGroup
+        '
+        Me.lblGroup.AutoSize = True
+        Me.lblGroup.BackColor = System.Drawing.Color.Transparent
+        Me.lblGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblGroup.Location = New System.Drawing.Point(25, 176)
+        Me.lblGroup.Name = "lblGroup"
+        Me.lblGroup.Size = New System.Drawing.Size(83, 15)
+        Me.lblGroup.TabIndex = 11
+        Me.lblGroup.Text = "Budget Group"
+        '
+        'chkRemoveZero
+        '
+        Me.chkRemoveZero.AutoSize = True
+        Me.chkRemoveZero.BackColor = System.Drawing.Color.Transparent
+        Me.chkRemoveZero.Checked = True
+        Me.chkRemoveZero.CheckState = System.Windows.Forms.CheckState.Checked
+        Me.chkRemoveZero.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkRemoveZero.Location = New System.Drawing.Point(489, 98)
+        Me.chkRemoveZero.Name = "chkRemoveZero"
+        Me.chkRemoveZero.Size = New System.Drawing.Size(143, 19)
+        Me.chkRemoveZero.TabIndex = 24
+        Me.chkRemoveZero.TabStop = False
+        Me.chkRemoveZero.Text = "Exclude Zero Amount"
+        Me.chkRemoveZero.UseVisualStyleBackColor = False
+        '
+        'chkShowDetail
+        '
+        Me.chkShowDetail.AutoSize = True
+        Me.chkShowDetail.BackColor = System.Drawing.Color.Transparent
+        Me.chkShowDetail.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkShowDetail.Location = New System.Drawing.Point(489, 123)
+        Me.chkShowDetail.Name = "chkShowDetail"
+        Me.chkShowDetail.Size = New System.Drawing.Size(144, 19)
+        Me.chkShowDetail.TabIndex = 25
+        Me.chkShowDetail.TabStop = False
+        Me.chkShowDetail.Text = "Include Account Code"
+        Me.chkShowDetail.UseVisualStyleBackColor = False
+        '
+        'lblEntity
+        '
+        Me.lblEntity.AutoSize = True
+        Me.lblEntity.BackColor = System.Drawing.Color.Transparent
+        Me.lblEntity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblEntity.Location = New System.Drawing.Point(25, 204)
+        Me.lblEntity.Name = "lblEntity"
+        Me.lblEntity.Size = New System.Drawing.Size(36, 15)
+        Me.lblEntity.TabIndex = 13
+        Me.lblEntity.Text = "Entity"
+        '
+        'dgReportList
+        '
+        Me.dgReportList.AllowUserToAddRows = False
+        Me.dgReportList.AllowUserToDeleteRows = False
+        Me.dgReportList.AllowUserToResizeColumns = False
+        Me.dgReportList.AllowUserToResizeRows = False
+        Me.dgReportList.BackgroundColor = System.Drawing.Color.White
+        Me.dgReportList.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.dgReportList.CellBorderStyle = System.Windows.Forms.DataGridViewCellBorderStyle.None
+        Me.dgReportList.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgReportList.DataGridContextMenu = True
+        Me.dgReportList.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnEnter
+        Me.dgReportList.Location = New System.Drawing.Point(700, 65)
+        Me.dgReportList.MultiSelect = False
+        Me.dgReportList.Name = "dgReportList"
+        Me.dgReportList.RowHeadersVisible = False
+        Me.dgReportList.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
+        Me.dgReportList.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.dgReportList.Size = New System.Drawing.Size(273, 335)
+        Me.dgReportList.TabIndex = 34
+        '
+        'lblFormatType
+        '
+        Me.lblFormatType.AutoSize = True
+        Me.lblFormatType.BackColor = System.Drawing.Color.Transparent
+        Me.lblFormatType.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
+        Me.lblFormatType.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.lblFormatType.Location = New System.Drawing.Point(690, 33)
+        Me.lblFormatType.Name = "lblFormatType"
+        Me.lblFormatType.Size = New System.Drawing.Size(86, 15)
+        Me.lblFormatType.TabIndex = 32
+        Me.lblFormatType.Text = "Format Type"
+        '
+        'lblSelectPeriodLine
+        '
+        Me.lblSelectPeriodLine.AutoSize = True
+        Me.lblSelectPeriodLine.BackColor = System.Drawing.Color.Transparent
+        Me.lblSelectPeriodLine.ForeColor = System.Drawing.Color.Gray
+        Me.lblSelectPeriodLine.Location = New System.Drawing.Point(124, 33)
+        Me.lblSelectPeriodLine.Name = "lblSelectPeriodLine"
+        Me.lblSelectPeriodLine.Size = New System.Drawing.Size(397, 13)
+        Me.lblSelectPeriodLine.TabIndex = 2
+        Me.lblSelectPeriodLine.Text = "_________________________________________________________________"
+        '
+        'lblFormatTypeLine
+        '
+        Me.lblFormatTypeLine.AutoSize = True
+        Me.lblFormatTypeLine.BackColor = System.Drawing.Color.Transparent
+        Me.lblFormatTypeLine.ForeColor = System.Drawing.Color.Gray
+        Me.lblFormatTypeLine.Location = New System.Drawing.Point(784, 35)
+        Me.lblFormatTypeLine.Name = "lblFormatTypeLine"
+        Me.lblFormatTypeLine.Size = New System.Drawing.Size(205, 13)
+        Me.lblFormatTypeLine.TabIndex = 33
+        Me.lblFormatTypeLine.Text = "_________________________________"
+        '
+        'Fmerge_DropDownPanel
+        '
+        Me.Fmerge_DropDownPanel.AutoControlMargin = 5
+        Me.Fmerge_DropDownPanel.BackColor = System.Drawing.Color.Transparent
+        Me.Fmerge_DropDownPanel.BackgroundImage = False
+        Me.Fmerge_DropDownPanel.BackgroundImageLayout = False
+        Me.Fmerge_DropDownPanel.BorderStyle = False
+        Me.Fmerge_DropDownPanel.ButtonShape = DrateTix.Fmerge_DropDownPanel.eButtonShape.Rounded
+        Me.Fmerge_DropDownPanel.Controls.Add(Me.chkPreviousM)
+        Me.Fmerge_DropDownPanel.Controls.Add(Me.chkPercentage)
+        Me.Fmerge_DropDownPanel.Controls.Add(Me.chkPriorYear)
+        Me.Fmerge_DropDownPanel.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Fmerge_DropDownPanel.ForeColor = System.Drawing.SystemColors.HotTrack
+        Me.Fmerge_DropDownPanel.GraphicAutoWidth = False
+        Me.Fmerge_DropDownPanel.GraphicBorderColor = System.Drawing.Color.Gray
+        Me.Fmerge_DropDownPanel.GraphicImage = Nothing
+        Me.Fmerge_DropDownPanel.GraphicWidth = 30
+        Me.Fmerge_DropDownPanel.HeaderWidth = 211
+        Me.Fmerge_DropDownPanel.IsOpen = True
+        Me.Fmerge_DropDownPanel.Location = New System.Drawing.Point(465, 211)
+        Me.Fmerge_DropDownPanel.Name = "Fmerge_DropDownPanel"
+        Me.Fmerge_DropDownPanel.PanelBackColorA = System.Drawing.Color.Transparent
+        Me.Fmerge_DropDownPanel.PanelBackColorB = System.Drawing.Color.Transparent
+        Me.Fmerge_DropDownPanel.PanelBorderColor = System.Drawing.Color.Transparent
+        Me.Fmerge_DropDownPanel.PanelGradientType = DrateTix.Fmerge_DropDownPanel.eGradientType.None
+        Me.Fmerge_DropDownPanel.PanelSize = New System.Drawing.Size(230, 125)
+        Me.Fmerge_DropDownPanel.PushPinState = DrateTix.Fmerge_DropDownPanel.ePushPinState.Horizontal
+        Me.Fmerge_DropDownPanel.ShowPushPin = False
+        Me.Fmerge_DropDownPanel.Size = New System.Drawing.Size(230, 146)
+        Me.Fmerge_DropDownPanel.StartUpState = DrateTix.Fmerge_DropDownPanel.eStartUpState.IsClose
+        Me.Fmerge_DropDownPanel.TabIndex = 28
+        Me.Fmerge_DropDownPanel.Text = "More options"
+        Me.Fmerge_DropDownPanel.TextBoxBackColorA = System.Drawing.Color.Transparent
+        Me.Fmerge_DropDownPanel.TextBoxBackColorB = System.Drawing.Color.Transparent
+        Me.Fmerge_DropDownPanel.TextBoxBorderColor = System.Drawing.Color.Transparent
+        Me.Fmerge_DropDownPanel.TextBoxGradientType = DrateTix.Fmerge_DropDownPanel.eGradientType.None
+        '
+        'chkPreviousM
+        '
+        Me.chkPreviousM.AutoSize = True
+        Me.chkPreviousM.BackColor = System.Drawing.Color.Transparent
+        Me.chkPreviousM.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkPreviousM.ForeColor = System.Drawing.Color.Black
+        Me.chkPreviousM.Location = New System.Drawing.Point(24, 89)
+        Me.chkPreviousM.Name = "chkPreviousM"
+        Me.chkPreviousM.Size = New System.Drawing.Size(158, 19)
+        Me.chkPreviousM.TabIndex = 31
+        Me.chkPreviousM.TabStop = False
+        Me.chkPreviousM.Text = "Previous Month/ Quarter"
+        Me.chkPreviousM.UseVisualStyleBackColor = False
+        '
+        'chkPercentage
+        '
+        Me.chkPercentage.AutoSize = True
+        Me.chkPercentage.BackColor = System.Drawing.Color.Transparent
+        Me.chkPercentage.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkPercentage.ForeColor = System.Drawing.Color.Black
+        Me.chkPercentage.Location = New System.Drawing.Point(24, 64)
+        Me.chkPercentage.Name = "chkPercentage"
+        Me.chkPercentage.Size = New System.Drawing.Size(89, 19)
+        Me.chkPercentage.TabIndex = 30
+        Me.chkPercentage.TabStop = False
+        Me.chkPercentage.Text = "Percentage"
+        Me.chkPercentage.UseVisualStyleBackColor = False
+        '
+        'chkPriorYear
+        '
+        Me.chkPriorYear.AutoSize = True
+        Me.chkPriorYear.BackColor = System.Drawing.Color.Transparent
+        Me.chkPriorYear.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkPriorYear.ForeColor = System.Drawing.Color.Black
+        Me.chkPriorYear.Location = New System.Drawing.Point(24, 39)
+        Me.chkPriorYear.Name = "chkPriorYear"
+        Me.chkPriorYear.Size = New System.Drawing.Size(80, 19)
+        Me.chkPriorYear.TabIndex = 29
+        Me.chkPriorYear.TabStop = False
+        Me.chkPriorYear.Text = "Prior Year"
+        Me.chkPriorYear.UseVisualStyleBackColor = False
+        '
+        'cboPlan
+        '
+        Me.cboPlan.AddFormDescription = Nothing
+        Me.cboPlan.AddFormName = Nothing
+        Me.cboPlan.AllowTextValidating = True
+        Me.cboPlan.assemblyName = Nothing
+        Me.cboPlan.BackColor = System.Drawing.Color.Transparent
+        Me.cboPlan.ConnectionString = Nothing
+        Me.cboPlan.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboPlan.DecimalPoint = 0
+        Me.cboPlan.IncludeField = Nothing
+        Me.cboPlan.IncludeID = False
+        Me.cboPlan.Location = New System.Drawing.Point(238, 257)
+        Me.cboPlan.LookupDataBinding = Nothing
+        Me.cboPlan.MaxLength = Nothing
+        Me.cboPlan.Name = "cboPlan"
+        Me.cboPlan.OrderBy = Nothing
+        Me.cboPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboPlan.ReturnValue = Nothing
+        Me.cboPlan.RowsPerPage = 0
+        Me.cboPlan.SetQuerry = Nothing
+        Me.cboPlan.Size = New System.Drawing.Size(212, 21)
+        Me.cboPlan.StarRankingField = Nothing
+        Me.cboPlan.TabIndex = 18
+        Me.cboPlan.WhereClause = Nothing
+        '
+        'lblPlan
+        '
+        Me.lblPlan.AutoSize = True
+        Me.lblPlan.BackColor = System.Drawing.Color.Transparent
+        Me.lblPlan.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPlan.Location = New System.Drawing.Point(25, 260)
+        Me.lblPlan.Name = "lblPlan"
+        Me.lblPlan.Size = New System.Drawing.Size(74, 15)
+        Me.lblPlan.TabIndex = 17
+        Me.lblPlan.Text = "Budget Plan"
+        '
+        'chkSaveUponClosing
+        '
+        Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
+        Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
+        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.MiddleLeft
+        Me.chkSaveUponClosing.Checked = False
+        Me.chkSaveUponClosing.GradientMode = FMergeControl.LinearGradientMode.Horizontal
+        Me.chkSaveUponClosing.LabelText = "[Check Box Description]"
+        Me.chkSaveUponClosing.Location = New System.Drawing.Point(2, 401)
+        Me.chkSaveUponClosing.Name = "chkSaveUponClosing"
+        Me.chkSaveUponClosing.Size = New System.Drawing.Size(164, 27)
+        Me.chkSaveUponClosing.TabIndex = 35
+        Me.chkSaveUponClosing.UseVisualStyleBackColor = False
+        '
+        'cboAdjustmentGroup
+        '
+        Me.cboAdjustmentGroup.AddFormDescription = Nothing
+        Me.cboAdjustmentGroup.AddFormName = Nothing
+        Me.cboAdjustmentGroup.AllowTextValidating = True
+        Me.cboAdjustmentGroup.assemblyName = Nothing
+        Me.cboAdjustmentGroup.BackColor = System.Drawing.Color.Transparent
+        Me.cboAdjustmentGroup.ConnectionString = Nothing
+        Me.cboAdjustmentGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboAdjustmentGroup.DecimalPoint = 0
+        Me.cboAdjustmentGroup.IncludeField = Nothing
+        Me.cboAdjustmentGroup.IncludeID = False
+        Me.cboAdjustmentGroup.Location = New System.Drawing.Point(238, 313)
+        Me.cboAdjustmentGroup.LookupDataBinding = Nothing
+        Me.cboAdjustmentGroup.MaxLength = Nothing
+        Me.cboAdjustmentGroup.Name = "cboAdjustmentGroup"
+        Me.cboAdjustmentGroup.OrderBy = Nothing
+        Me.cboAdjustmentGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboAdjustmentGroup.ReturnValue = Nothing
+        Me.cboAdjustmentGroup.RowsPerPage = 0
+        Me.cboAdjustmentGroup.SetQuerry = Nothing
+        Me.cboAdjustmentGroup.Size = New System.Drawing.Size(212, 21)
+        Me.cboAdjustmentGroup.StarRankingField = Nothing
+        Me.cboAdjustmentGroup.TabIndex = 22
+        Me.cboAdjustmentGroup.Visible = False
+        Me.cboAdjustmentGroup.WhereClause = Nothing
+        '
+        'lblAdjustmentGroup
+        '
+        Me.lblAdjustmentGroup.AutoSize = True
+        Me.lblAdjustmentGroup.BackColor = System.Drawing.Color.Transparent
+        Me.lblAdjustmentGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblAdjustmentGroup.Location = New System.Drawing.Point(25, 317)
+        Me.lblAdjustmentGroup.Name = "lblAdjustmentGroup"
+        Me.lblAdjustmentGroup.Size = New System.Drawing.Size(85, 15)
+        Me.lblAdjustmentGroup.TabIndex = 21
+        Me.lblAdjustmentGroup.Text = "Journal Group"
+        Me.lblAdjustmentGroup.Visible = False
+        '
+        'chkActualEqualBudget
+        '
+        Me.chkActualEqualBudget.AutoSize = True
+        Me.chkActualEqualBudget.BackColor = System.Drawing.Color.Transparent
+        Me.chkActualEqualBudget.Location = New System.Drawing.Point(238, 342)
+        Me.chkActualEqualBudget.Name = "chkActualEqualBudget"
+        Me.chkActualEqualBudget.Size = New System.Drawing.Size(212, 17)
+        Me.chkActualEqualBudget.TabIndex = 23
+        Me.chkActualEqualBudget.Text = "Based on budget group's consol journal"
+        Me.chkActualEqualBudget.UseVisualStyleBackColor = False
+        '
+        'cboReportingPeriodLatestYr
+        '
+        Me.cboReportingPeriodLatestYr.AddFormDescription = Nothing
+        Me.cboReportingPeriodLatestYr.AddFormName = Nothing
+        Me.cboReportingPeriodLatestYr.AllowTextValidating = True
+        Me.cboReportingPeriodLatestYr.assemblyName = Nothing
+        Me.cboReportingPeriodLatestYr.BackColor = System.Drawing.Color.Transparent
+        Me.cboReportingPeriodLatestYr.ConnectionString = Nothing
+        Me.cboReportingPeriodLatestYr.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboReportingPeriodLatestYr.DecimalPoint = 0
+        Me.cboReportingPeriodLatestYr.IncludeField = Nothing
+        Me.cboReportingPeriodLatestYr.IncludeID = False
+        Me.cboReportingPeriodLatestYr.Location = New System.Drawing.Point(238, 145)
+        Me.cboReportingPeriodLatestYr.LookupDataBinding = Nothing
+        Me.cboReportingPeriodLatestYr.MaxLength = Nothing
+        Me.cboReportingPeriodLatestYr.Name = "cboReportingPeriodLatestYr"
+        Me.cboReportingPeriodLatestYr.OrderBy = Nothing
+        Me.cboReportingPeriodLatestYr.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboReportingPeriodLatestYr.ReturnValue = Nothing
+        Me.cboReportingPeriodLatestYr.RowsPerPage = 0
+        Me.cboReportingPeriodLatestYr.SetQuerry = Nothing
+        Me.cboReportingPeriodLatestYr.Size = New System.Drawing.Size(211, 21)
+        Me.cboReportingPeriodLatestYr.StarRankingField = Nothing
+        Me.cboReportingPeriodLatestYr.TabIndex = 10
+        Me.cboReportingPeriodLatestYr.WhereClause = Nothing
+        '
+        'lblReportingPeriodLatestYr
+        '
+        Me.lblReportingPeriodLatestYr.AutoSize = True
+        Me.lblReportingPeriodLatestYr.BackColor = System.Drawing.Color.Transparent
+        Me.lblReportingPeriodLatestYr.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblReportingPeriodLatestYr.Location = New System.Drawing.Point(25, 149)
+        Me.lblReportingPeriodLatestYr.Name = "lblReportingPeriodLatestYr"
+        Me.lblReportingPeriodLatestYr.Size = New System.Drawing.Size(205, 15)
+        Me.lblReportingPeriodLatestYr.TabIndex = 9
+        Me.lblReportingPeriodLatestYr.Text = "Reporting Period for The Latest Year"
+        '
+        'cboReportingPeriod
+        '
+        Me.cboReportingPeriod.AddFormDescription = Nothing
+        Me.cboReportingPeriod.AddFormName = Nothing
+        Me.cboReportingPeriod.AllowTextValidating = True
+        Me.cboReportingPeriod.assemblyName = Nothing
+        Me.cboReportingPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.cboReportingPeriod.ConnectionString = Nothing
+        Me.cboReportingPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboReportingPeriod.DecimalPoint = 0
+        Me.cboReportingPeriod.IncludeField = Nothing
+        Me.cboReportingPeriod.IncludeID = False
+        Me.cboReportingPeriod.Location = New System.Drawing.Point(238, 117)
+        Me.cboReportingPeriod.LookupDataBinding = Nothing
+        Me.cboReportingPeriod.MaxLength = Nothing
+        Me.cboReportingPeriod.Name = "cboReportingPeriod"
+        Me.cboReportingPeriod.OrderBy = Nothing
+        Me.cboReportingPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboReportingPeriod.ReturnValue = Nothing
+        Me.cboReportingPeriod.RowsPerPage = 0
+        Me.cboReportingPeriod.SetQuerry = Nothing
+        Me.cboReportingPeriod.Size = New System.Drawing.Size(211, 21)
+        Me.cboReportingPeriod.StarRankingField = Nothing
+        Me.cboReportingPeriod.TabIndex = 8
+        Me.cboReportingPeriod.WhereClause = Nothing
+        '
+        'lblReportingPeriod
+        '
+        Me.lblReportingPeriod.AutoSize = True
+        Me.lblReportingPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.lblReportingPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblReportingPeriod.Location = New System.Drawing.Point(25, 120)
+        Me.lblReportingPeriod.Name = "lblReportingPeriod"
+        Me.lblReportingPeriod.Size = New System.Drawing.Size(100, 15)
+        Me.lblReportingPeriod.TabIndex = 7
+        Me.lblReportingPeriod.Text = "Reporting Period"
+        '
+        'cboToYear
+        '
+        Me.cboToYear.AddFormDescription = Nothing
+        Me.cboToYear.AddFormName = Nothing
+        Me.cboToYear.AllowTextValidating = True
+        Me.cboToYear.assemblyName = Nothing
+        Me.cboToYear.BackColor = System.Drawing.Color.Transparent
+        Me.cboToYear.ConnectionString = Nothing
+        Me.cboToYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboToYear.DecimalPoint = 0
+        Me.cboToYear.IncludeField = Nothing
+        Me.cboToYear.IncludeID = False
+        Me.cboToYear.Location = New System.Drawing.Point(238, 89)
+        Me.cboToYear.LookupDataBinding = Nothing
+        Me.cboToYear.MaxLength = Nothing
+        Me.cboToYear.Name = "cboToYear"
+        Me.cboToYear.OrderBy = Nothing
+        Me.cboToYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboToYear.ReturnValue = Nothing
+        Me.cboToYear.RowsPerPage = 0
+        Me.cboToYear.SetQuerry = Nothing
+        Me.cboToYear.Size = New System.Drawing.Size(211, 21)
+        Me.cboToYear.StarRankingField = Nothing
+        Me.cboToYear.TabIndex = 6
+        Me.cboToYear.WhereClause = Nothing
+        '
+        'lblToYear
+        '
+        Me.lblToYear.AutoSize = True
+        Me.lblToYear.BackColor = System.Drawing.Color.Transparent
+        Me.lblToYear.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblToYear.Location = New System.Drawing.Point(25, 92)
+        Me.lblToYear.Name = "lblToYear"
+        Me.lblToYear.Size = New System.Drawing.Size(49, 15)
+        Me.lblToYear.TabIndex = 5
+        Me.lblToYear.Text = "To Year"
+        '
+        'cboFromYear
+        '
+        Me.cboFromYear.AddFormDescription = Nothing
+        Me.cboFromYear.AddFormName = Nothing
+        Me.cboFromYear.AllowTextValidating = True
+        Me.cboFromYear.assemblyName = Nothing
+        Me.cboFromYear.BackColor = System.Drawing.Color.Transparent
+        Me.cboFromYear.ConnectionString = Nothing
+        Me.cboFromYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboFromYear.DecimalPoint = 0
+        Me.cboFromYear.IncludeField = Nothing
+        Me.cboFromYear.IncludeID = False
+        Me.cboFromYear.Location = New System.Drawing.Point(238, 61)
+        Me.cboFromYear.LookupDataBinding = Nothing
+        Me.cboFromYear.MaxLength = Nothing
+        Me.cboFromYear.Name = "cboFromYear"
+        Me.cboFromYear.OrderBy = Nothing
+        Me.cboFromYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboFromYear.ReturnValue = Nothing
+        Me.cboFromYear.RowsPerPage = 0
+        Me.cboFromYear.SetQuerry = Nothing
+        Me.cboFromYear.Size = New System.Drawing.Size(211, 21)
+        Me.cboFromYear.StarRankingField = Nothing
+        Me.cboFromYear.TabIndex = 4
+        Me.cboFromYear.WhereClause = Nothing
+        '
+        'lblFromYear
+        '
+        Me.lblFromYear.AutoSize = True
+        Me.lblFromYear.BackColor = System.Drawing.Color.Transparent
+        Me.lblFromYear.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblFromYear.Location = New System.Drawing.Point(25, 65)
+        Me.lblFromYear.Name = "lblFromYear"
+        Me.lblFromYear.Size = New System.Drawing.Size(64, 15)
+        Me.lblFromYear.TabIndex = 3
+        Me.lblFromYear.Text = "From Year"
+        '
+        'chkYearLeft
+        '
+        Me.chkYearLeft.AutoSize = True
+        Me.chkYearLeft.BackColor = System.Drawing.Color.Transparent
+        Me.chkYearLeft.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkYearLeft.Location = New System.Drawing.Point(489, 148)
+        Me.chkYearLeft.Name = "chkYearLeft"
+        Me.chkYearLeft.Size = New System.Drawing.Size(147, 19)
+        Me.chkYearLeft.TabIndex = 26
+        Me.chkYearLeft.TabStop = False
+        Me.chkYearLeft.Text = "Latest Year on the Left"
+        Me.chkYearLeft.UseVisualStyleBackColor = False
+        '
+        'chkCustomDetailTotalOnly
+        '
+        Me.chkCustomDetailTotalOnly.AutoSize = True
+        Me.chkCustomDetailTotalOnly.BackColor = System.Drawing.Color.Transparent
+        Me.chkCustomDetailTotalOnly.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkCustomDetailTotalOnly.Location = New System.Drawing.Point(489, 172)
+        Me.chkCustomDetailTotalOnly.Name = "chkCustomDetailTotalOnly"
+        Me.chkCustomDetailTotalOnly.Size = New System.Drawing.Size(201, 19)
+        Me.chkCustomDetailTotalOnly.TabIndex = 27
+        Me.chkCustomDetailTotalOnly.TabStop = False
+        Me.chkCustomDetailTotalOnly.Text = "Custom Detail - Show Total Only"
+        Me.chkCustomDetailTotalOnly.UseVisualStyleBackColor = False
+        '
+        'cboView
+        '
+        Me.cboView.AddFormDescription = Nothing
+        Me.cboView.AddFormName = Nothing
+        Me.cboView.AllowTextValidating = True
+        Me.cboView.assemblyName = Nothing
+        Me.cboView.BackColor = System.Drawing.Color.Transparent
+        Me.cboView.ConnectionString = Nothing
+        Me.cboView.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboView.DecimalPoint = 0
+        Me.cboView.IncludeField = Nothing
+        Me.cboView.IncludeID = False
+        Me.cboView.Location = New System.Drawing.Point(238, 285)
+        Me.cboView.LookupDataBinding = Nothing
+        Me.cboView.MaxLength = Nothing
+        Me.cboView.Name = "cboView"
+        Me.cboView.OrderBy = Nothing
+        Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboView.ReturnValue = Nothing
+        Me.cboView.RowsPerPage = 0
+        Me.cboView.SetQuerry = Nothing
+        Me.cboView.Size = New System.Drawing.Size(212, 21)
+        Me.cboView.StarRankingField = Nothing
+        Me.cboView.TabIndex = 20
+        Me.cboView.WhereClause = Nothing
+        '
+        'lblView
+        '
+        Me.lblView.AutoSize = True
+        Me.lblView.BackColor = System.Drawing.Color.Transparent
+        Me.lblView.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblView.Location = New System.Drawing.Point(25, 289)
+        Me.lblView.Name = "lblView"
+        Me.lblView.Size = New System.Drawing.Size(33, 15)
+        Me.lblView.TabIndex = 19
+        Me.lblView.Text = "View"
+        '
+        'Rpt_Budget_BSYearRange
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(991, 429)
+        Me.Name = "Rpt_Budget_BSYearRange"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.Text = "Financial Position Variance Analysis"
+        Me.bpnlBsForm.ResumeLayout(False)
+        Me.bpnlBsForm.PerformLayout()
+        CType(Me.dgReportList, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.Fmerge_DropDownPanel.ResumeLayout(False)
+        Me.Fmerge_DropDownPanel.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents lblSelectPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents cboLevel As DrateTix.FMerge_LookUp
+    Friend WithEvents lblLevel As System.Windows.Forms.Label
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
+    Friend WithEvents lblGroup As System.Windows.Forms.Label
+    Friend WithEvents chkRemoveZero As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowDetail As System.Windows.Forms.CheckBox
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents dgReportList As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblFormatType As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriodLine As System.Windows.Forms.Label
+    Friend WithEvents lblFormatTypeLine As System.Windows.Forms.Label
+    Friend WithEvents Fmerge_DropDownPanel As DrateTix.Fmerge_DropDownPanel
+    Friend WithEvents chkPreviousM As System.Windows.Forms.CheckBox
+    Friend WithEvents chkPercentage As System.Windows.Forms.CheckBox
+    Friend WithEvents chkPriorYear As System.Windows.Forms.CheckBox
+    Friend WithEvents cboPlan As DrateTix.FMerge_LookUp
+    Friend WithEvents lblPlan As System.Windows.Forms.Label
+    Public WithEvents chkSaveUponClosing As FMergeControl.FMerge_CheckBoxThm
+    Friend WithEvents lblAdjustmentGroup As System.Windows.Forms.Label
+    Friend WithEvents cboAdjustmentGroup As DrateTix.FMerge_LookUp
+    Friend WithEvents chkActualEqualBudget As System.Windows.Forms.CheckBox
+    Friend WithEvents cboReportingPeriodLatestYr As DrateTix.FMerge_LookUp
+    Friend WithEvents lblReportingPeriodLatestYr As System.Windows.Forms.Label
+    Friend WithEvents cboReportingPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents lblReportingPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboToYear As DrateTix.FMerge_LookUp
+    Friend WithEvents lblToYear As System.Windows.Forms.Label
+    Friend WithEvents cboFromYear As DrateTix.FMerge_LookUp
+    Friend WithEvents lblFromYear As System.Windows.Forms.Label
+    Friend WithEvents chkYearLeft As System.Windows.Forms.CheckBox
+    Friend WithEvents chkCustomDetailTotalOnly As System.Windows.Forms.CheckBox
+    Friend WithEvents cboView As DrateTix.FMerge_LookUp
+    Friend WithEvents lblView As System.Windows.Forms.Label
+
+End Class

@@ -1,0 +1,466 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Trx_Budget_JEntry_Template
+    Inherits LorbeFen.bsForm
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.lblJournalLine = New System.Windows.Forms.Label
+        Me.lblJournal = New System.Windows.Forms.Label
+        Me.cboEntity = New DrateTix.FMerge_LookUp
+        Me.lblEntity = New System.Windows.Forms.Label
+        Me.cboInvestingCo = New DrateTix.FMerge_LookUp
+        Me.lblGroup = New System.Windows.Forms.Label
+        Me.lblCode = New System.Windows.Forms.Label
+        Me.txtCode = New DrateTix.FMerge_TextBox
+        Me.lblDescription = New System.Windows.Forms.Label
+        Me.txtDescription = New DrateTix.FMerge_TextBox
+        Me.lblAggregateCode = New System.Windows.Forms.Label
+        Me.txtAggregate = New DrateTix.FMerge_TextBox
+        Me.lblDetailLine = New System.Windows.Forms.Label
+        Me.lblDetail = New System.Windows.Forms.Label
+        Me.dgvDetails = New DrateTix.FMerge_DataGridViewEntry(Me.components)
+        Me.lblBalance = New System.Windows.Forms.Label
+        Me.txtDiff = New DrateTix.FMerge_TextBox
+        Me.txtTotalCredit = New DrateTix.FMerge_TextBox
+        Me.txtTotalDebit = New DrateTix.FMerge_TextBox
+        Me.lblTotal = New System.Windows.Forms.Label
+        Me.txtRemarks = New DrateTix.FMerge_TextBox
+        Me.lblRemarks = New System.Windows.Forms.Label
+        Me.lblAggregateCode3 = New System.Windows.Forms.Label
+        Me.txtAggregate3 = New DrateTix.FMerge_TextBox
+        Me.tabInfomation.SuspendLayout()
+        Me.tabpSummary.SuspendLayout()
+        Me.tabpDetails.SuspendLayout()
+        Me.bpnlTabPage.SuspendLayout()
+        Me.bpnlBsForm.SuspendLayout()
+        CType(Me.dgvDetails, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'tabInfomation
+        '
+        Me.tabInfomation.Size = New System.Drawing.Size(979, 541)
+        '
+        'tabpSummary
+        '
+        Me.tabpSummary.Size = New System.Drawing.Size(971, 515)
+        '
+        'tabpDetails
+        '
+        Me.tabpDetails.Size = New System.Drawing.Size(971, 515)
+        '
+        'bpnlTabPage
+        '
+        Me.bpnlTabPage.Controls.Add(Me.lblAggregateCode3)
+        Me.bpnlTabPage.Controls.Add(Me.txtAggregate3)
+        Me.bpnlTabPage.Controls.Add(Me.txtRemarks)
+        Me.bpnlTabPage.Controls.Add(Me.lblRemarks)
+        Me.bpnlTabPage.Controls.Add(Me.lblBalance)
+        Me.bpnlTabPage.Controls.Add(Me.txtDiff)
+        Me.bpnlTabPage.Controls.Add(Me.txtTotalCredit)
+        Me.bpnlTabPage.Controls.Add(Me.txtTotalDebit)
+        Me.bpnlTabPage.Controls.Add(Me.lblTotal)
+        Me.bpnlTabPage.Controls.Add(Me.dgvDetails)
+        Me.bpnlTabPage.Controls.Add(Me.lblDetailLine)
+        Me.bpnlTabPage.Controls.Add(Me.lblDetail)
+        Me.bpnlTabPage.Controls.Add(Me.lblAggregateCode)
+        Me.bpnlTabPage.Controls.Add(Me.txtAggregate)
+        Me.bpnlTabPage.Controls.Add(Me.txtDescription)
+        Me.bpnlTabPage.Controls.Add(Me.lblDescription)
+        Me.bpnlTabPage.Controls.Add(Me.txtCode)
+        Me.bpnlTabPage.Controls.Add(Me.lblCode)
+        Me.bpnlTabPage.Controls.Add(Me.cboEntity)
+        Me.bpnlTabPage.Controls.Add(Me.lblEntity)
+        Me.bpnlTabPage.Controls.Add(Me.cboInvestingCo)
+        Me.bpnlTabPage.Controls.Add(Me.lblGroup)
+        Me.bpnlTabPage.Controls.Add(Me.lblJournalLine)
+        Me.bpnlTabPage.Controls.Add(Me.lblJournal)
+        Me.bpnlTabPage.Size = New System.Drawing.Size(965, 509)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblJournal, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblJournalLine, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblGroup, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboInvestingCo, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblEntity, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboEntity, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblCode, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtCode, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblDescription, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtDescription, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtAggregate, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblAggregateCode, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblDetail, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblDetailLine, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.dgvDetails, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblTotal, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtTotalDebit, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtTotalCredit, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtDiff, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblBalance, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblRemarks, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtRemarks, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtAggregate3, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblAggregateCode3, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.Size = New System.Drawing.Size(965, 25)
+        Me.tlbBsForm.TabIndex = 25
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Size = New System.Drawing.Size(979, 541)
+        '
+        'dgvSummary
+        '
+        Me.dgvSummary.AddFormDescription = "Budget Journal Entry Template"
+        Me.dgvSummary.AddFormName = "Budget Journal Entry Template"
+        Me.dgvSummary.DGVTitle = "Budget Journal Entry Template"
+        Me.dgvSummary.Size = New System.Drawing.Size(965, 509)
+        '
+        'lblJournalLine
+        '
+        Me.lblJournalLine.AutoSize = True
+        Me.lblJournalLine.ForeColor = System.Drawing.Color.Gray
+        Me.lblJournalLine.Location = New System.Drawing.Point(71, 28)
+        Me.lblJournalLine.Name = "lblJournalLine"
+        Me.lblJournalLine.Size = New System.Drawing.Size(859, 13)
+        Me.lblJournalLine.TabIndex = 2
+        Me.lblJournalLine.Text = "__________" & "__________" & "__________" & "__________" & _
+            "__________" & "__________" & "__________" & "__________" & _
+            "__________" & "__________" & "__________" & "__________" & _
+            "__________" & "__________" & "__"
+        '
+        'lblJournal
+        '
+        Me.lblJournal.AutoSize = True
+        Me.lblJournal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblJournal.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.lblJournal.Location = New System.Drawing.Point(9, 32)
+        Me.lblJournal.Name = "lblJournal"
+        Me.lblJournal.Size = New System.Drawing.Size(55, 15)
+        Me.lblJournal.TabIndex = 1
+        Me.lblJournal.Text = "Journal"
+        '
+        'cboEntity
+        '
+        Me.cboEntity.AddFormDescription = "Entity"
+        Me.cboEntity.AddFormName = "M_Entity"
+        Me.cboEntity.AllowTextValidating = True
+        Me.cboEntity.assemblyName = "ObreRix"
+        Me.cboEntity.BackColor = System.Drawing.Color.Transparent
+        Me.cboEntity.ConnectionString = Nothing
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.cString
+        Me.cboEntity.DecimalPoint = 0
+        Me.cboEntity.IncludeField = Nothing
+        Me.cboEntity.IncludeID = False
+        Me.cboEntity.Location = New System.Drawing.Point(174, 130)
+        Me.cboEntity.LookupDataBinding = Nothing
+        Me.cboEntity.MaxLength = Nothing
+        Me.cboEntity.Name = "cboEntity"
+        Me.cboEntity.OrderBy = Nothing
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.PK
+        Me.cboEntity.ReturnValue = Nothing
+        Me.cboEntity.RowsPerPage = 0
+        Me.cboEntity.SetQuerry = Nothing
+        Me.cboEntity.Size = New System.Drawing.Size(280, 21)
+        Me.cboEntity.StarRankingField = Nothing
+        Me.cboEntity.TabIndex = 10
+        Me.cboEntity.WhereClause = Nothing
+        '
+        'lblEntity
+        '
+        Me.lblEntity.AutoSize = True
+        Me.lblEntity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblEntity.Location = New System.Drawing.Point(17, 132)
+        Me.lblEntity.Name = "lblEntity"
+        Me.lblEntity.Size = New System.Drawing.Size(36, 15)
+        Me.lblEntity.TabIndex = 9
+        Me.lblEntity.Text = "Entity"
+        '
+        'cboInvestingCo
+        '
+        Me.cboInvestingCo.AddFormDescription = "Group"
+        Me.cboInvestingCo.AddFormName = "M_ReportingGroup"
+        Me.cboInvestingCo.AllowTextValidating = True
+        Me.cboInvestingCo.assemblyName = "LorbeFen"
+        Me.cboInvestingCo.BackColor = System.Drawing.Color.Transparent
+        Me.cboInvestingCo.ConnectionString = Nothing
+        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.cString
+        Me.cboInvestingCo.DecimalPoint = 0
+        Me.cboInvestingCo.IncludeField = Nothing
+        Me.cboInvestingCo.IncludeID = False
+        Me.cboInvestingCo.Location = New System.Drawing.Point(174, 105)
+        Me.cboInvestingCo.LookupDataBinding = Nothing
+        Me.cboInvestingCo.MaxLength = Nothing
+        Me.cboInvestingCo.Name = "cboInvestingCo"
+        Me.cboInvestingCo.OrderBy = Nothing
+        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.PK
+        Me.cboInvestingCo.ReturnValue = Nothing
+        Me.cboInvestingCo.RowsPerPage = 0
+        Me.cboInvestingCo.SetQuerry = Nothing
+        Me.cboInvestingCo.Size = New System.Drawing.Size(280, 21)
+        Me.cboInvestingCo.StarRankingField = Nothing
+        Me.cboInvestingCo.TabIndex = 8
+        Me.cboInvestingCo.WhereClause = Nothing
+        '
+        'lblGroup
+        '
+        Me.lblGroup.AutoSize = True
+        Me.lblGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblGroup.Location = New System.Drawing.Point(17, 107)
+        Me.lblGroup.Name = "lblGroup"
+        Me.lblGroup.Size = New System.Drawing.Size(98, 15)
+        Me.lblGroup.TabIndex = 7
+        Me.lblGroup.Text = "Reporting Group"
+        '
+        'lblCode
+        '
+        Me.lblCode.AutoSize = True
+        Me.lblCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblCode.Location = New System.Drawing.Point(17, 61)
+        Me.lblCode.Name = "lblCode"
+        Me.lblCode.Size = New System.Drawing.Size(91, 15)
+        Me.lblCode.TabIndex = 3
+        Me.lblCode.Text = "Template Code"
+        '
+        'txtCode
+        '
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtCode.Location = New System.Drawing.Point(174, 57)
+        Me.txtCode.MaxLength = 20
+        Me.txtCode.Name = "txtCode"
+        Me.txtCode.Size = New System.Drawing.Size(280, 20)
+        Me.txtCode.TabIndex = 4
+        '
+        'lblDescription
+        '
+        Me.lblDescription.AutoSize = True
+        Me.lblDescription.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblDescription.Location = New System.Drawing.Point(17, 84)
+        Me.lblDescription.Name = "lblDescription"
+        Me.lblDescription.Size = New System.Drawing.Size(69, 15)
+        Me.lblDescription.TabIndex = 5
+        Me.lblDescription.Text = "Description"
+        '
+        'txtDescription
+        '
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtDescription.Location = New System.Drawing.Point(174, 81)
+        Me.txtDescription.MaxLength = 100
+        Me.txtDescription.Name = "txtDescription"
+        Me.txtDescription.Size = New System.Drawing.Size(280, 20)
+        Me.txtDescription.TabIndex = 6
+        '
+        'lblAggregateCode
+        '
+        Me.lblAggregateCode.AutoSize = True
+        Me.lblAggregateCode.Location = New System.Drawing.Point(502, 61)
+        Me.lblAggregateCode.Name = "lblAggregateCode"
+        Me.lblAggregateCode.Size = New System.Drawing.Size(93, 13)
+        Me.lblAggregateCode.TabIndex = 11
+        Me.lblAggregateCode.Text = "Aggregate Code 2"
+        '
+        'txtAggregate
+        '
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtAggregate.Location = New System.Drawing.Point(601, 57)
+        Me.txtAggregate.MaxLength = 100
+        Me.txtAggregate.Name = "txtAggregate"
+        Me.txtAggregate.Size = New System.Drawing.Size(280, 20)
+        Me.txtAggregate.TabIndex = 12
+        Me.txtAggregate.Tag = "AggregateCode"
+        '
+        'lblDetailLine
+        '
+        Me.lblDetailLine.AutoSize = True
+        Me.lblDetailLine.ForeColor = System.Drawing.Color.DarkGray
+        Me.lblDetailLine.Location = New System.Drawing.Point(67, 155)
+        Me.lblDetailLine.Name = "lblDetailLine"
+        Me.lblDetailLine.Size = New System.Drawing.Size(871, 13)
+        Me.lblDetailLine.TabIndex = 16
+        Me.lblDetailLine.Text = "__________" & "__________" & "__________" & "__________" & _
+            "__________" & "__________" & "__________" & "__________" & _
+            "__________" & "__________" & "__________" & "__________" & _
+            "__________" & "__________" & "____"
+        '
+        'lblDetail
+        '
+        Me.lblDetail.AutoSize = True
+        Me.lblDetail.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblDetail.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.lblDetail.Location = New System.Drawing.Point(9, 160)
+        Me.lblDetail.Name = "lblDetail"
+        Me.lblDetail.Size = New System.Drawing.Size(52, 15)
+        Me.lblDetail.TabIndex = 15
+        Me.lblDetail.Text = "Details"
+        '
+        'dgvDetails
+        '
+        Me.dgvDetails.AllowUserToDeleteRows = False
+        Me.dgvDetails.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.dgvDetails.BackgroundColor = System.Drawing.Color.White
+        Me.dgvDetails.CellBorderStyle = System.Windows.Forms.DataGridViewCellBorderStyle.Raised
+        Me.dgvDetails.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvDetails.DataGridContextMenu = True
+        Me.dgvDetails.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnEnter
+        Me.dgvDetails.Location = New System.Drawing.Point(12, 178)
+        Me.dgvDetails.MultiSelect = False
+        Me.dgvDetails.Name = "dgvDetails"
+        Me.dgvDetails.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
+        Me.dgvDetails.Size = New System.Drawing.Size(927, 277)
+        Me.dgvDetails.TabIndex = 17
+        '
+        'lblBalance
+        '
+        Me.lblBalance.AutoSize = True
+        Me.lblBalance.Location = New System.Drawing.Point(608, 488)
+        Me.lblBalance.Name = "lblBalance"
+        Me.lblBalance.Size = New System.Drawing.Size(46, 13)
+        Me.lblBalance.TabIndex = 23
+        Me.lblBalance.Text = "Balance"
+        '
+        'txtDiff
+        '
+        Me.txtDiff.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtDiff.Enabled = False
+        Me.txtDiff.Location = New System.Drawing.Point(660, 484)
+        Me.txtDiff.Name = "txtDiff"
+        Me.txtDiff.Size = New System.Drawing.Size(132, 20)
+        Me.txtDiff.TabIndex = 24
+        Me.txtDiff.TabStop = False
+        '
+        'txtTotalCredit
+        '
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtTotalCredit.Enabled = False
+        Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtTotalCredit.Location = New System.Drawing.Point(798, 461)
+        Me.txtTotalCredit.Name = "txtTotalCredit"
+        Me.txtTotalCredit.Size = New System.Drawing.Size(132, 21)
+        Me.txtTotalCredit.TabIndex = 22
+        Me.txtTotalCredit.TabStop = False
+        '
+        'txtTotalDebit
+        '
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtTotalDebit.Enabled = False
+        Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtTotalDebit.Location = New System.Drawing.Point(660, 461)
+        Me.txtTotalDebit.Name = "txtTotalDebit"
+        Me.txtTotalDebit.Size = New System.Drawing.Size(132, 21)
+        Me.txtTotalDebit.TabIndex = 21
+        Me.txtTotalDebit.TabStop = False
+        '
+        'lblTotal
+        '
+        Me.lblTotal.AutoSize = True
+        Me.lblTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblTotal.Location = New System.Drawing.Point(608, 461)
+        Me.lblTotal.Name = "lblTotal"
+        Me.lblTotal.Size = New System.Drawing.Size(34, 15)
+        Me.lblTotal.TabIndex = 20
+        Me.lblTotal.Text = "Total"
+        '
+        'txtRemarks
+        '
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtRemarks.Location = New System.Drawing.Point(92, 461)
+        Me.txtRemarks.Multiline = True
+        Me.txtRemarks.Name = "txtRemarks"
+        Me.txtRemarks.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.txtRemarks.Size = New System.Drawing.Size(482, 40)
+        Me.txtRemarks.TabIndex = 19
+        Me.txtRemarks.Tag = "Remarks"
+        '
+        'lblRemarks
+        '
+        Me.lblRemarks.AutoSize = True
+        Me.lblRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblRemarks.Location = New System.Drawing.Point(17, 461)
+        Me.lblRemarks.Name = "lblRemarks"
+        Me.lblRemarks.Size = New System.Drawing.Size(57, 15)
+        Me.lblRemarks.TabIndex = 18
+        Me.lblRemarks.Text = "Remarks"
+        '
+        'lblAggregateCode3
+        '
+        Me.lblAggregateCode3.AutoSize = True
+        Me.lblAggregateCode3.Location = New System.Drawing.Point(502, 84)
+        Me.lblAggregateCode3.Name = "lblAggregateCode3"
+        Me.lblAggregateCode3.Size = New System.Drawing.Size(93, 13)
+        Me.lblAggregateCode3.TabIndex = 13
+        Me.lblAggregateCode3.Text = "Aggregate Code 3"
+        '
+        'txtAggregate3
+        '
+        Me.txtAggregate3.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtAggregate3.Location = New System.Drawing.Point(601, 81)
+        Me.txtAggregate3.MaxLength = 20
+        Me.txtAggregate3.Name = "txtAggregate3"
+        Me.txtAggregate3.Size = New System.Drawing.Size(280, 20)
+        Me.txtAggregate3.TabIndex = 14
+        Me.txtAggregate3.Tag = ""
+        '
+        'Trx_Budget_JEntry_Template
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(979, 541)
+        Me.Name = "Trx_Budget_JEntry_Template"
+        Me.Text = "Journal Entry Template"
+        Me.tabInfomation.ResumeLayout(False)
+        Me.tabpSummary.ResumeLayout(False)
+        Me.tabpDetails.ResumeLayout(False)
+        Me.bpnlTabPage.ResumeLayout(False)
+        Me.bpnlTabPage.PerformLayout()
+        Me.bpnlBsForm.ResumeLayout(False)
+        CType(Me.dgvDetails, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Public WithEvents lblJournalLine As System.Windows.Forms.Label
+    Public WithEvents lblJournal As System.Windows.Forms.Label
+    Public WithEvents lblCode As System.Windows.Forms.Label
+    Public WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Public WithEvents lblEntity As System.Windows.Forms.Label
+    Public WithEvents cboInvestingCo As DrateTix.FMerge_LookUp
+    Public WithEvents lblGroup As System.Windows.Forms.Label
+    Public WithEvents txtDescription As DrateTix.FMerge_TextBox
+    Public WithEvents lblDescription As System.Windows.Forms.Label
+    Public WithEvents txtCode As DrateTix.FMerge_TextBox
+    Public WithEvents lblAggregateCode As System.Windows.Forms.Label
+    Public WithEvents txtAggregate As DrateTix.FMerge_TextBox
+    Friend WithEvents lblDetailLine As System.Windows.Forms.Label
+    Friend WithEvents lblDetail As System.Windows.Forms.Label
+    Friend WithEvents dgvDetails As DrateTix.FMerge_DataGridViewEntry
+    Public WithEvents lblBalance As System.Windows.Forms.Label
+    Public WithEvents txtDiff As DrateTix.FMerge_TextBox
+    Public WithEvents txtTotalCredit As DrateTix.FMerge_TextBox
+    Public WithEvents txtTotalDebit As DrateTix.FMerge_TextBox
+    Public WithEvents lblTotal As System.Windows.Forms.Label
+    Public WithEvents txtRemarks As DrateTix.FMerge_TextBox
+    Friend WithEvents lblRemarks As System.Windows.Forms.Label
+    Public WithEvents lblAggregateCode3 As System.Windows.Forms.Label
+    Public WithEvents txtAggregate3 As DrateTix.FMerge_TextBox
+
+End Class

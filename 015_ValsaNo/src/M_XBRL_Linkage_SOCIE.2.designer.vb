@@ -1,0 +1,49 @@
+Partial Class M_XBRL_Linkage_SOCIE
+    Inherits bsForm
+
+    Friend WithEvents cboObreRixSource As DrateTix.FMerge_LookUp
+    Friend WithEvents lblObreRixSource As System.Windows.Forms.Label
+    Public WithEvents lblDesc As System.Windows.Forms.Label
+    Public WithEvents txtDesc As DrateTix.FMerge_TextBox
+    Public WithEvents lblCode As System.Windows.Forms.Label
+    Public WithEvents txtCode As DrateTix.FMerge_TextBox
+    Friend WithEvents lblSetup As System.Windows.Forms.Label
+    Friend WithEvents lblSetupLine As System.Windows.Forms.Label
+    Friend WithEvents lblDetails As System.Windows.Forms.Label
+    Friend WithEvents lblDetailLine As System.Windows.Forms.Label
+    Public WithEvents tabXBRL As System.Windows.Forms.TabControl
+    Friend WithEvents TabLinkage As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlAccAmtSetup As VbPowerPack.BlendPanel
+    Public WithEvents cboSOCIESubTransTo As DrateTix.FMerge_LookUp
+    Public WithEvents lblSOCIESubTransTo As System.Windows.Forms.Label
+    Public WithEvents cboSOCIESubTransFrom As DrateTix.FMerge_LookUp
+    Public WithEvents lblSOCIESubTransFrom As System.Windows.Forms.Label
+    Public WithEvents cboSOCIEMainTransaction As DrateTix.FMerge_LookUp
+    Public WithEvents lblSOCIEMainTransaction As System.Windows.Forms.Label
+    Friend WithEvents txtColElementText As DrateTix.FMerge_TextBox
+    Friend WithEvents lblColElementText As System.Windows.Forms.Label
+    Friend WithEvents cboXBRLCategory As DrateTix.FMerge_LookUp
+    Friend WithEvents lblXBRLCategory As System.Windows.Forms.Label
+    Friend WithEvents cboXBRLWorksheet As DrateTix.FMerge_LookUp
+    Friend WithEvents lblXBRLWorksheet As System.Windows.Forms.Label
+    Friend WithEvents cboXBRLItem As DrateTix.FMerge_LookUp
+    Friend WithEvents lblXBRLItem As System.Windows.Forms.Label
+    Friend WithEvents txtElementText As DrateTix.FMerge_TextBox
+    Friend WithEvents lblElementText As System.Windows.Forms.Label
+    Friend WithEvents txtElementID As DrateTix.FMerge_TextBox
+    Friend WithEvents lblElementID As System.Windows.Forms.Label
+    Friend WithEvents cboXBRLSection As DrateTix.FMerge_LookUp
+    Friend WithEvents lblXBRLSection As System.Windows.Forms.Label
+    Public WithEvents cboValueType As DrateTix.FMerge_LookUp
+    Public WithEvents cboNature As DrateTix.FMerge_LookUp
+    Public WithEvents lblValueType As System.Windows.Forms.Label
+    Public WithEvents lblNature As System.Windows.Forms.Label
+    Friend WithEvents cboXBRLSet As DrateTix.FMerge_LookUp
+    Friend WithEvents lblXBRLSet As System.Windows.Forms.Label
+    Public WithEvents cboSOCIESubCategory As DrateTix.FMerge_LookUp
+    Public WithEvents lblSOCIESubCategory As System.Windows.Forms.Label
+    Public WithEvents cboSOCIEMainCategory As DrateTix.FMerge_LookUp
+    Public WithEvents lblSOCIEMainCategory As System.Windows.Forms.Label
+    Friend WithEvents lblLinkageSetupLine As System.Windows.Forms.Label
+    Public WithEvents cboTransType As DrateTix.FMerge_LookUp
+End Class

@@ -1,0 +1,190 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Rpt_AdvInterco_Matrix
+    Inherits ValsaNo.bsFormSingle
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.cboType = New DrateTix.FMerge_LookUp
+        Me.lblTransaction = New System.Windows.Forms.Label
+        Me.cboFromPeriod = New DrateTix.FMerge_LookUp
+        Me.lblFromPeriod = New System.Windows.Forms.Label
+        Me.lblSelectPeriodLine = New System.Windows.Forms.Label
+        Me.lblSelectPeriod = New System.Windows.Forms.Label
+        Me.chkSaveUponClosing = New FMergeControl.FMerge_CheckBoxThm
+        Me.bpnlBsForm.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Controls.Add(Me.chkSaveUponClosing)
+        Me.bpnlBsForm.Controls.Add(Me.cboType)
+        Me.bpnlBsForm.Controls.Add(Me.lblTransaction)
+        Me.bpnlBsForm.Controls.Add(Me.cboFromPeriod)
+        Me.bpnlBsForm.Controls.Add(Me.lblFromPeriod)
+        Me.bpnlBsForm.Controls.Add(Me.lblSelectPeriodLine)
+        Me.bpnlBsForm.Controls.Add(Me.lblSelectPeriod)
+        Me.bpnlBsForm.Size = New System.Drawing.Size(476, 222)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblSelectPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblSelectPeriodLine, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblFromPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboFromPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblTransaction, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboType, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkSaveUponClosing, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.ShowExportButton = False
+        Me.tlbBsForm.ShowGenerateButton = False
+        Me.tlbBsForm.ShowImportButton = False
+        Me.tlbBsForm.ShowPrintButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(476, 25)
+        Me.tlbBsForm.TabIndex = 8
+        '
+        'cboType
+        '
+        Me.cboType.AddFormDescription = Nothing
+        Me.cboType.AddFormName = Nothing
+        Me.cboType.AllowTextValidating = True
+        Me.cboType.assemblyName = Nothing
+        Me.cboType.BackColor = System.Drawing.Color.Transparent
+        Me.cboType.ConnectionString = Nothing
+        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.User_ID
+        Me.cboType.DecimalPoint = 0
+        Me.cboType.IncludeField = Nothing
+        Me.cboType.IncludeID = False
+        Me.cboType.Location = New System.Drawing.Point(116, 87)
+        Me.cboType.LookupDataBinding = Nothing
+        Me.cboType.MaxLength = Nothing
+        Me.cboType.Name = "cboType"
+        Me.cboType.OrderBy = Nothing
+        Me.cboType.QuerryType = CType(0, DrateTix.FMerge_LookUp.intQuerryType)
+        Me.cboType.ReturnValue = Nothing
+        Me.cboType.RowsPerPage = 0
+        Me.cboType.SetQuerry = Nothing
+        Me.cboType.Size = New System.Drawing.Size(331, 21)
+        Me.cboType.StarRankingField = Nothing
+        Me.cboType.TabIndex = 4
+        Me.cboType.WhereClause = Nothing
+        '
+        'lblTransaction
+        '
+        Me.lblTransaction.AutoSize = True
+        Me.lblTransaction.BackColor = System.Drawing.Color.Transparent
+        Me.lblTransaction.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblTransaction.Location = New System.Drawing.Point(28, 90)
+        Me.lblTransaction.Name = "lblTransaction"
+        Me.lblTransaction.Size = New System.Drawing.Size(71, 15)
+        Me.lblTransaction.TabIndex = 3
+        Me.lblTransaction.Text = "Transaction"
+        '
+        'cboFromPeriod
+        '
+        Me.cboFromPeriod.AddFormDescription = Nothing
+        Me.cboFromPeriod.AddFormName = Nothing
+        Me.cboFromPeriod.AllowTextValidating = True
+        Me.cboFromPeriod.assemblyName = Nothing
+        Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.cboFromPeriod.ConnectionString = Nothing
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.User_ID
+        Me.cboFromPeriod.DecimalPoint = 0
+        Me.cboFromPeriod.IncludeField = Nothing
+        Me.cboFromPeriod.IncludeID = False
+        Me.cboFromPeriod.Location = New System.Drawing.Point(115, 120)
+        Me.cboFromPeriod.LookupDataBinding = Nothing
+        Me.cboFromPeriod.MaxLength = Nothing
+        Me.cboFromPeriod.Name = "cboFromPeriod"
+        Me.cboFromPeriod.OrderBy = Nothing
+        Me.cboFromPeriod.QuerryType = CType(1, DrateTix.FMerge_LookUp.intQuerryType)
+        Me.cboFromPeriod.ReturnValue = Nothing
+        Me.cboFromPeriod.RowsPerPage = 0
+        Me.cboFromPeriod.SetQuerry = Nothing
+        Me.cboFromPeriod.Size = New System.Drawing.Size(225, 21)
+        Me.cboFromPeriod.StarRankingField = Nothing
+        Me.cboFromPeriod.TabIndex = 6
+        Me.cboFromPeriod.WhereClause = Nothing
+        '
+        'lblFromPeriod
+        '
+        Me.lblFromPeriod.AutoSize = True
+        Me.lblFromPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.lblFromPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblFromPeriod.Location = New System.Drawing.Point(30, 123)
+        Me.lblFromPeriod.Name = "lblFromPeriod"
+        Me.lblFromPeriod.Size = New System.Drawing.Size(43, 15)
+        Me.lblFromPeriod.TabIndex = 5
+        Me.lblFromPeriod.Text = "Period"
+        '
+        'lblSelectPeriodLine
+        '
+        Me.lblSelectPeriodLine.AutoSize = True
+        Me.lblSelectPeriodLine.BackColor = System.Drawing.Color.Transparent
+        Me.lblSelectPeriodLine.ForeColor = System.Drawing.Color.Silver
+        Me.lblSelectPeriodLine.Location = New System.Drawing.Point(120, 53)
+        Me.lblSelectPeriodLine.Name = "lblSelectPeriodLine"
+        Me.lblSelectPeriodLine.Size = New System.Drawing.Size(349, 13)
+        Me.lblSelectPeriodLine.TabIndex = 2
+        Me.lblSelectPeriodLine.Text = "_________________________________________________________" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10)
+        '
+        'lblSelectPeriod
+        '
+        Me.lblSelectPeriod.AutoSize = True
+        Me.lblSelectPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.lblSelectPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
+        Me.lblSelectPeriod.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.lblSelectPeriod.Location = New System.Drawing.Point(8, 53)
+        Me.lblSelectPeriod.Name = "lblSelectPeriod"
+        Me.lblSelectPeriod.Size = New System.Drawing.Size(106, 15)
+        Me.lblSelectPeriod.TabIndex = 1
+        Me.lblSelectPeriod.Text = "Filtering Option"
+        '
+        'chkSaveUponClosing
+        '
+        Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
+        Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
+        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.MiddleLeft
+        Me.chkSaveUponClosing.Checked = False
+        Me.chkSaveUponClosing.GradientMode = FMergeControl.LinearGradientMode.Horizontal
+        Me.chkSaveUponClosing.LabelText = "[Check Box Description]"
+        Me.chkSaveUponClosing.Location = New System.Drawing.Point(0, 195)
+        Me.chkSaveUponClosing.Name = "chkSaveUponClosing"
+        Me.chkSaveUponClosing.Size = New System.Drawing.Size(164, 27)
+        Me.chkSaveUponClosing.TabIndex = 7
+        Me.chkSaveUponClosing.UseVisualStyleBackColor = False
+        '
+        'Rpt_AdvInterco_Matrix
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(476, 222)
+        Me.Name = "Rpt_AdvInterco_Matrix"
+        Me.Text = "Report (Matrix)"
+        Me.bpnlBsForm.ResumeLayout(False)
+        Me.bpnlBsForm.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents cboType As DrateTix.FMerge_LookUp
+    Friend WithEvents lblTransaction As System.Windows.Forms.Label
+    Friend WithEvents cboFromPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents lblFromPeriod As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriodLine As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriod As System.Windows.Forms.Label
+    Public WithEvents chkSaveUponClosing As FMergeControl.FMerge_CheckBoxThm
+End Class

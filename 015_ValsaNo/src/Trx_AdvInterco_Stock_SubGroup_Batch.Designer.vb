@@ -1,0 +1,376 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Trx_AdvInterco_Stock_SubGroup_Batch
+    Inherits ValsaNo.bsForm
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle
+        Me.lblBatch = New System.Windows.Forms.Label
+        Me.cboBatch = New DrateTix.FMerge_LookUp
+        Me.btnBrowse = New System.Windows.Forms.Button
+        Me.txtImportLocation = New DrateTix.FMerge_TextBox
+        Me.lblDirectory = New System.Windows.Forms.Label
+        Me.lblPeriod = New System.Windows.Forms.Label
+        Me.cboPeriod = New DrateTix.FMerge_LookUp
+        Me.ChkAll = New System.Windows.Forms.CheckBox
+        Me.lblDetailLine = New System.Windows.Forms.Label
+        Me.chkShowAll = New System.Windows.Forms.CheckBox
+        Me.lblDetail = New System.Windows.Forms.Label
+        Me.dgvDetails = New DrateTix.FMerge_DataGridViewEntry(Me.components)
+        Me.FolderBrowserDialog = New System.Windows.Forms.FolderBrowserDialog
+        Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog
+        Me.chkAllowReimport = New System.Windows.Forms.CheckBox
+        Me.cboImportOption = New DrateTix.FMerge_LookUp
+        Me.lblImportOption = New System.Windows.Forms.Label
+        Me.tabInfomation.SuspendLayout()
+        Me.tabpSummary.SuspendLayout()
+        Me.tabpDetails.SuspendLayout()
+        Me.bpnlTabPage.SuspendLayout()
+        Me.bpnlBsForm.SuspendLayout()
+        CType(Me.dgvDetails, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'tabInfomation
+        '
+        Me.tabInfomation.Size = New System.Drawing.Size(984, 546)
+        '
+        'tabpSummary
+        '
+        Me.tabpSummary.Size = New System.Drawing.Size(970, 520)
+        '
+        'tabpDetails
+        '
+        Me.tabpDetails.Size = New System.Drawing.Size(976, 520)
+        '
+        'bpnlTabPage
+        '
+        Me.bpnlTabPage.Controls.Add(Me.cboImportOption)
+        Me.bpnlTabPage.Controls.Add(Me.lblImportOption)
+        Me.bpnlTabPage.Controls.Add(Me.chkAllowReimport)
+        Me.bpnlTabPage.Controls.Add(Me.dgvDetails)
+        Me.bpnlTabPage.Controls.Add(Me.ChkAll)
+        Me.bpnlTabPage.Controls.Add(Me.lblDetailLine)
+        Me.bpnlTabPage.Controls.Add(Me.chkShowAll)
+        Me.bpnlTabPage.Controls.Add(Me.lblDetail)
+        Me.bpnlTabPage.Controls.Add(Me.lblPeriod)
+        Me.bpnlTabPage.Controls.Add(Me.cboPeriod)
+        Me.bpnlTabPage.Controls.Add(Me.lblBatch)
+        Me.bpnlTabPage.Controls.Add(Me.cboBatch)
+        Me.bpnlTabPage.Controls.Add(Me.btnBrowse)
+        Me.bpnlTabPage.Controls.Add(Me.txtImportLocation)
+        Me.bpnlTabPage.Controls.Add(Me.lblDirectory)
+        Me.bpnlTabPage.Size = New System.Drawing.Size(970, 514)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblDirectory, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtImportLocation, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.btnBrowse, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboBatch, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblBatch, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboPeriod, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblPeriod, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblDetail, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.chkShowAll, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblDetailLine, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.ChkAll, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.dgvDetails, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.chkAllowReimport, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblImportOption, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboImportOption, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.ShowCopyButton = True
+        Me.tlbBsForm.ShowDownButton = False
+        Me.tlbBsForm.ShowProcessButton = True
+        Me.tlbBsForm.ShowUpButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(970, 25)
+        Me.tlbBsForm.TabIndex = 16
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Size = New System.Drawing.Size(984, 546)
+        '
+        'dgvSummary
+        '
+        Me.dgvSummary.Size = New System.Drawing.Size(964, 514)
+        '
+        'lblBatch
+        '
+        Me.lblBatch.AutoSize = True
+        Me.lblBatch.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblBatch.Location = New System.Drawing.Point(17, 38)
+        Me.lblBatch.Name = "lblBatch"
+        Me.lblBatch.Size = New System.Drawing.Size(103, 15)
+        Me.lblBatch.TabIndex = 1
+        Me.lblBatch.Text = "Batch Description"
+        '
+        'cboBatch
+        '
+        Me.cboBatch.AddFormDescription = ""
+        Me.cboBatch.AddFormName = ""
+        Me.cboBatch.AllowTextValidating = False
+        Me.cboBatch.assemblyName = ""
+        Me.cboBatch.BackColor = System.Drawing.Color.Transparent
+        Me.cboBatch.ConnectionString = Nothing
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboBatch.DecimalPoint = 0
+        Me.cboBatch.IncludeField = Nothing
+        Me.cboBatch.IncludeID = False
+        Me.cboBatch.Location = New System.Drawing.Point(148, 36)
+        Me.cboBatch.LookupDataBinding = Nothing
+        Me.cboBatch.MaxLength = Nothing
+        Me.cboBatch.Name = "cboBatch"
+        Me.cboBatch.OrderBy = Nothing
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
+        Me.cboBatch.ReturnValue = Nothing
+        Me.cboBatch.RowsPerPage = 0
+        Me.cboBatch.SetQuerry = Nothing
+        Me.cboBatch.Size = New System.Drawing.Size(255, 21)
+        Me.cboBatch.StarRankingField = Nothing
+        Me.cboBatch.TabIndex = 2
+        Me.cboBatch.WhereClause = Nothing
+        '
+        'btnBrowse
+        '
+        Me.btnBrowse.Location = New System.Drawing.Point(510, 58)
+        Me.btnBrowse.Name = "btnBrowse"
+        Me.btnBrowse.Size = New System.Drawing.Size(30, 23)
+        Me.btnBrowse.TabIndex = 5
+        Me.btnBrowse.Text = "..."
+        Me.btnBrowse.UseVisualStyleBackColor = True
+        '
+        'txtImportLocation
+        '
+        Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.Normal
+        Me.txtImportLocation.Location = New System.Drawing.Point(148, 59)
+        Me.txtImportLocation.Name = "txtImportLocation"
+        Me.txtImportLocation.ReadOnly = True
+        Me.txtImportLocation.Size = New System.Drawing.Size(360, 20)
+        Me.txtImportLocation.TabIndex = 4
+        '
+        'lblDirectory
+        '
+        Me.lblDirectory.AutoSize = True
+        Me.lblDirectory.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblDirectory.Location = New System.Drawing.Point(17, 61)
+        Me.lblDirectory.Name = "lblDirectory"
+        Me.lblDirectory.Size = New System.Drawing.Size(97, 15)
+        Me.lblDirectory.TabIndex = 3
+        Me.lblDirectory.Text = "Default Directory"
+        '
+        'lblPeriod
+        '
+        Me.lblPeriod.AutoSize = True
+        Me.lblPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPeriod.Location = New System.Drawing.Point(563, 38)
+        Me.lblPeriod.Name = "lblPeriod"
+        Me.lblPeriod.Size = New System.Drawing.Size(43, 15)
+        Me.lblPeriod.TabIndex = 8
+        Me.lblPeriod.Text = "Period"
+        '
+        'cboPeriod
+        '
+        Me.cboPeriod.AddFormDescription = "Financial Period"
+        Me.cboPeriod.AddFormName = "M_FinancialSetup"
+        Me.cboPeriod.AllowTextValidating = True
+        Me.cboPeriod.assemblyName = "ObreRix"
+        Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.cboPeriod.ConnectionString = Nothing
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboPeriod.DecimalPoint = 0
+        Me.cboPeriod.IncludeField = Nothing
+        Me.cboPeriod.IncludeID = False
+        Me.cboPeriod.Location = New System.Drawing.Point(658, 36)
+        Me.cboPeriod.LookupDataBinding = Nothing
+        Me.cboPeriod.MaxLength = Nothing
+        Me.cboPeriod.Name = "cboPeriod"
+        Me.cboPeriod.OrderBy = Nothing
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.PeriodQueryFinancialSetUp
+        Me.cboPeriod.ReturnValue = Nothing
+        Me.cboPeriod.RowsPerPage = 0
+        Me.cboPeriod.SetQuerry = Nothing
+        Me.cboPeriod.Size = New System.Drawing.Size(255, 21)
+        Me.cboPeriod.StarRankingField = Nothing
+        Me.cboPeriod.TabIndex = 9
+        Me.cboPeriod.WhereClause = Nothing
+        '
+        'ChkAll
+        '
+        Me.ChkAll.AutoSize = True
+        Me.ChkAll.BackColor = System.Drawing.Color.Transparent
+        Me.ChkAll.Location = New System.Drawing.Point(800, 110)
+        Me.ChkAll.Name = "ChkAll"
+        Me.ChkAll.Size = New System.Drawing.Size(67, 17)
+        Me.ChkAll.TabIndex = 13
+        Me.ChkAll.Text = "Show All"
+        Me.ChkAll.UseVisualStyleBackColor = False
+        '
+        'lblDetailLine
+        '
+        Me.lblDetailLine.AutoSize = True
+        Me.lblDetailLine.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblDetailLine.ForeColor = System.Drawing.Color.Gray
+        Me.lblDetailLine.Location = New System.Drawing.Point(58, 104)
+        Me.lblDetailLine.Name = "lblDetailLine"
+        Me.lblDetailLine.Size = New System.Drawing.Size(728, 15)
+        Me.lblDetailLine.TabIndex = 11
+        Me.lblDetailLine.Text = "_______________________________________________________________________________________________________"
+        '
+        'chkShowAll
+        '
+        Me.chkShowAll.AutoSize = True
+        Me.chkShowAll.BackColor = System.Drawing.Color.Transparent
+        Me.chkShowAll.Location = New System.Drawing.Point(872, 110)
+        Me.chkShowAll.Name = "chkShowAll"
+        Me.chkShowAll.Size = New System.Drawing.Size(73, 17)
+        Me.chkShowAll.TabIndex = 14
+        Me.chkShowAll.Text = "Select All "
+        Me.chkShowAll.UseVisualStyleBackColor = False
+        '
+        'lblDetail
+        '
+        Me.lblDetail.AutoSize = True
+        Me.lblDetail.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblDetail.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.lblDetail.Location = New System.Drawing.Point(10, 108)
+        Me.lblDetail.Name = "lblDetail"
+        Me.lblDetail.Size = New System.Drawing.Size(52, 15)
+        Me.lblDetail.TabIndex = 10
+        Me.lblDetail.Text = "Details"
+        '
+        'dgvDetails
+        '
+        Me.dgvDetails.AllowUserToAddRows = False
+        Me.dgvDetails.AllowUserToDeleteRows = False
+        Me.dgvDetails.AllowUserToResizeColumns = False
+        Me.dgvDetails.AllowUserToResizeRows = False
+        Me.dgvDetails.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.dgvDetails.BackgroundColor = System.Drawing.Color.White
+        Me.dgvDetails.CellBorderStyle = System.Windows.Forms.DataGridViewCellBorderStyle.Raised
+        Me.dgvDetails.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvDetails.DataGridContextMenu = False
+        Me.dgvDetails.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnEnter
+        Me.dgvDetails.Location = New System.Drawing.Point(4, 132)
+        Me.dgvDetails.MultiSelect = False
+        Me.dgvDetails.Name = "dgvDetails"
+        DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle2.BackColor = System.Drawing.Color.LightSteelBlue
+        DataGridViewCellStyle2.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle2.ForeColor = System.Drawing.SystemColors.WindowText
+        DataGridViewCellStyle2.SelectionBackColor = System.Drawing.Color.LightSteelBlue
+        DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgvDetails.RowHeadersDefaultCellStyle = DataGridViewCellStyle2
+        Me.dgvDetails.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
+        Me.dgvDetails.Size = New System.Drawing.Size(956, 374)
+        Me.dgvDetails.TabIndex = 15
+        '
+        'OpenFileDialog
+        '
+        Me.OpenFileDialog.FileName = "OpenFileDialog"
+        '
+        'chkAllowReimport
+        '
+        Me.chkAllowReimport.AutoSize = True
+        Me.chkAllowReimport.Location = New System.Drawing.Point(800, 85)
+        Me.chkAllowReimport.Name = "chkAllowReimport"
+        Me.chkAllowReimport.Size = New System.Drawing.Size(147, 17)
+        Me.chkAllowReimport.TabIndex = 12
+        Me.chkAllowReimport.Text = "Overwrite existing records"
+        Me.chkAllowReimport.UseVisualStyleBackColor = True
+        '
+        'cboImportOption
+        '
+        Me.cboImportOption.AddFormDescription = ""
+        Me.cboImportOption.AddFormName = ""
+        Me.cboImportOption.AllowTextValidating = True
+        Me.cboImportOption.assemblyName = ""
+        Me.cboImportOption.BackColor = System.Drawing.Color.Transparent
+        Me.cboImportOption.ConnectionString = Nothing
+        Me.cboImportOption.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboImportOption.DecimalPoint = 0
+        Me.cboImportOption.IncludeField = Nothing
+        Me.cboImportOption.IncludeID = False
+        Me.cboImportOption.Location = New System.Drawing.Point(148, 81)
+        Me.cboImportOption.LookupDataBinding = Nothing
+        Me.cboImportOption.MaxLength = Nothing
+        Me.cboImportOption.Name = "cboImportOption"
+        Me.cboImportOption.OrderBy = Nothing
+        Me.cboImportOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
+        Me.cboImportOption.ReturnValue = Nothing
+        Me.cboImportOption.RowsPerPage = 0
+        Me.cboImportOption.SetQuerry = Nothing
+        Me.cboImportOption.Size = New System.Drawing.Size(300, 21)
+        Me.cboImportOption.StarRankingField = Nothing
+        Me.cboImportOption.TabIndex = 7
+        Me.cboImportOption.TabStop = False
+        Me.cboImportOption.Visible = False
+        Me.cboImportOption.WhereClause = Nothing
+        '
+        'lblImportOption
+        '
+        Me.lblImportOption.AutoSize = True
+        Me.lblImportOption.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
+        Me.lblImportOption.Location = New System.Drawing.Point(17, 85)
+        Me.lblImportOption.Name = "lblImportOption"
+        Me.lblImportOption.Size = New System.Drawing.Size(81, 15)
+        Me.lblImportOption.TabIndex = 6
+        Me.lblImportOption.Text = "Import Option"
+        Me.lblImportOption.Visible = False
+        '
+        'Trx_AdvInterco_Stock_SubGroup_Batch
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(984, 546)
+        Me.Name = "Trx_AdvInterco_Stock_SubGroup_Batch"
+        Me.Text = "Interco Balance/Transaction (Entity Level) Import/Export Batch"
+        Me.tabInfomation.ResumeLayout(False)
+        Me.tabpSummary.ResumeLayout(False)
+        Me.tabpDetails.ResumeLayout(False)
+        Me.bpnlTabPage.ResumeLayout(False)
+        Me.bpnlTabPage.PerformLayout()
+        Me.bpnlBsForm.ResumeLayout(False)
+        CType(Me.dgvDetails, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents lblBatch As System.Windows.Forms.Label
+    Friend WithEvents cboBatch As DrateTix.FMerge_LookUp
+    Friend WithEvents btnBrowse As System.Windows.Forms.Button
+    Friend WithEvents txtImportLocation As DrateTix.FMerge_TextBox
+    Friend WithEvents lblDirectory As System.Windows.Forms.Label
+    Friend WithEvents lblPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents ChkAll As System.Windows.Forms.CheckBox
+    Friend WithEvents lblDetailLine As System.Windows.Forms.Label
+    Friend WithEvents chkShowAll As System.Windows.Forms.CheckBox
+    Friend WithEvents lblDetail As System.Windows.Forms.Label
+    Friend WithEvents dgvDetails As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents FolderBrowserDialog As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents chkAllowReimport As System.Windows.Forms.CheckBox
+    Friend WithEvents cboImportOption As DrateTix.FMerge_LookUp
+    Friend WithEvents lblImportOption As System.Windows.Forms.Label
+
+End Class

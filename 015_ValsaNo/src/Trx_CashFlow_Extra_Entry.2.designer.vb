@@ -1,0 +1,50 @@
+Partial Class Trx_CashFlow_Extra_Entry
+    Inherits ValsaNo.bsForm
+
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents lblPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents lblDetailLine As System.Windows.Forms.Label
+    Friend WithEvents lblDetails As System.Windows.Forms.Label
+    Public WithEvents tabCashFlowExtra As System.Windows.Forms.TabControl
+    Friend WithEvents TabCFMovGroup As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlCFMovGroup As VbPowerPack.BlendPanel
+    Friend WithEvents TabCFMovEntity As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlCFMovEntity As VbPowerPack.BlendPanel
+    Friend WithEvents dgvCFMovEntity As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblCFMovEntityLine As System.Windows.Forms.Label
+    Friend WithEvents lblCFMovEntity As System.Windows.Forms.Label
+    Friend WithEvents TabCFTrfGroup As System.Windows.Forms.TabPage
+    Friend WithEvents dgvCFMovGroup As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblCFMovGroupLine As System.Windows.Forms.Label
+    Friend WithEvents bpnlUnrealProfit As VbPowerPack.BlendPanel
+    Friend WithEvents dgvTrfInOutGroup As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblCFTrfInOutGroupLine As System.Windows.Forms.Label
+    Friend WithEvents lblCFTrfInOutGroup As System.Windows.Forms.Label
+    Friend WithEvents numAddAvrRate As DrateTix.FMerge_NumberBox
+    Friend WithEvents numAddAvrDesc As DrateTix.FMerge_TextBox
+    Friend WithEvents numAddAvrCode As DrateTix.FMerge_TextBox
+    Friend WithEvents btnRate As System.Windows.Forms.Button
+    Friend WithEvents TabCFTrfEntity As System.Windows.Forms.TabPage
+    Friend WithEvents BlendPanel1 As VbPowerPack.BlendPanel
+    Friend WithEvents BlendPanel2 As VbPowerPack.BlendPanel
+    Friend WithEvents lblCFTrfInOutEntityLine As System.Windows.Forms.Label
+    Friend WithEvents lblCFTrfInOutEntity As System.Windows.Forms.Label
+    Friend WithEvents dgvTrfInOutEntity As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblCFMvGroupTotal As System.Windows.Forms.Label
+    Friend WithEvents txtCFMvEntityTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblCFMvEntityTotal As System.Windows.Forms.Label
+    Friend WithEvents txtCFTrfGroupTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblCFTrfGroupTotal As System.Windows.Forms.Label
+    Friend WithEvents txtCFTrfEntityTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblCFTrfEntityTotal As System.Windows.Forms.Label
+    Friend WithEvents txtCFMvGroupTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblCFMovGroup As System.Windows.Forms.Label
+    Friend WithEvents lblCurAvrRate As System.Windows.Forms.Label
+    Friend WithEvents chkHideZeroAmt As System.Windows.Forms.CheckBox
+    Friend WithEvents lblCurCloRate As System.Windows.Forms.Label
+    Friend WithEvents numAddCloRate As DrateTix.FMerge_NumberBox
+    Friend WithEvents numAddCloDesc As DrateTix.FMerge_TextBox
+    Friend WithEvents numAddCloCode As DrateTix.FMerge_TextBox
+End Class

@@ -1,0 +1,53 @@
+Partial Class Trx_Compare_Tool
+    Inherits ValsaNo.bsForm
+
+    Friend WithEvents chkL3ExpectedValue As System.Windows.Forms.CheckBox
+    Friend WithEvents chkL3NetVar As System.Windows.Forms.CheckBox
+    Friend WithEvents chkL3VarZero As System.Windows.Forms.CheckBox
+    Friend WithEvents dgvLevel3 As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblLevel3Line As System.Windows.Forms.Label
+    Friend WithEvents lblLevel3 As System.Windows.Forms.Label
+    Friend WithEvents bpnlLevel4 As VbPowerPack.BlendPanel
+    Friend WithEvents dgvLevel4Detail As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents chkL4ExpectedValue As System.Windows.Forms.CheckBox
+    Friend WithEvents chkL4NetVar As System.Windows.Forms.CheckBox
+    Friend WithEvents chkL4VarZero As System.Windows.Forms.CheckBox
+    Friend WithEvents dgvLevel4 As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblLevel4Line As System.Windows.Forms.Label
+    Friend WithEvents lblLevel4 As System.Windows.Forms.Label
+    Friend WithEvents bpnlSingleLl4 As VbPowerPack.BlendPanel
+    Friend WithEvents chkMapWithError As System.Windows.Forms.CheckBox
+    Friend WithEvents chkMapL4 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkUnMap As System.Windows.Forms.CheckBox
+    Friend WithEvents dgvSingleL4 As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblSingleL4Line As System.Windows.Forms.Label
+    Friend WithEvents lblSingleL4 As System.Windows.Forms.Label
+    Friend WithEvents cboMainCat As DrateTix.FMerge_LookUp
+    Friend WithEvents lblMainCat As System.Windows.Forms.Label
+    Friend WithEvents cboFilterLevel4 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblFilterLevel4 As System.Windows.Forms.Label
+    Friend WithEvents lblSubCat As System.Windows.Forms.Label
+    Friend WithEvents cboSubCat As DrateTix.FMerge_LookUp
+    Friend WithEvents chkMapWithoutError As System.Windows.Forms.CheckBox
+    Friend WithEvents txtSingleL4TotalMappedAmt As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtSingleL4TotalTBAmt As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblSingleTotal As System.Windows.Forms.Label
+    Friend WithEvents txtSingleL4MapAmt As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblSingleL4MapAmt As System.Windows.Forms.Label
+    Friend WithEvents btnSingleL4Jr As System.Windows.Forms.Button
+    Friend WithEvents txtSingleL4NetVar As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblSingleL4NetVar As System.Windows.Forms.Label
+    Friend WithEvents txtSingleL4Adj As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblSingleL4Adj As System.Windows.Forms.Label
+    Friend WithEvents txtSingleL4Var As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblSingleL4Var As System.Windows.Forms.Label
+    Friend WithEvents txtSingleL4ExpResult As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblSingleL4ExpResult As System.Windows.Forms.Label
+    Friend WithEvents txtLevel2Total As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblLevel2Total As System.Windows.Forms.Label
+    Friend WithEvents txtLevel3Total As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblLevel3Total As System.Windows.Forms.Label
+    Friend WithEvents txtLevel4Total As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblLevel4Total As System.Windows.Forms.Label
+    Friend WithEvents cboRedunLevel4 As DrateTix.FMerge_LookUp
+End Class

@@ -1,0 +1,52 @@
+Partial Class Trx_Compare_Tool
+    Inherits ValsaNo.bsForm
+
+    Friend WithEvents lblEntity As Windows.Forms.Label
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents lblPeriod As Windows.Forms.Label
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents lblDetailLine As Windows.Forms.Label
+    Friend WithEvents lblDetails As Windows.Forms.Label
+    Public WithEvents tabComparing As Windows.Forms.TabControl
+    Friend WithEvents TabCompareTB As Windows.Forms.TabPage
+    Friend WithEvents bpnlCompareTB As VbPowerPack.BlendPanel
+    Friend WithEvents TabCompareMapping As Windows.Forms.TabPage
+    Friend WithEvents bpnlMapping As VbPowerPack.BlendPanel
+    Friend WithEvents dgvMapping As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblMappingLine As Windows.Forms.Label
+    Friend WithEvents lblMapping As Windows.Forms.Label
+    Friend WithEvents TabCompareL2 As Windows.Forms.TabPage
+    Friend WithEvents dgvTB As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblTBLine As Windows.Forms.Label
+    Friend WithEvents TabCompareL3 As Windows.Forms.TabPage
+    Friend WithEvents BlendPanel1 As VbPowerPack.BlendPanel
+    Friend WithEvents lblTBTotal As Windows.Forms.Label
+    Friend WithEvents txtTBDebit As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblTB As Windows.Forms.Label
+    Friend WithEvents txtDescription As DrateTix.FMerge_TextBox
+    Friend WithEvents lblDescription As Windows.Forms.Label
+    Friend WithEvents txtCode As DrateTix.FMerge_TextBox
+    Friend WithEvents lblCode As Windows.Forms.Label
+    Friend WithEvents cboVersion As DrateTix.FMerge_LookUp
+    Friend WithEvents lblVersion As Windows.Forms.Label
+    Friend WithEvents TabCompareL4 As Windows.Forms.TabPage
+    Friend WithEvents TabCompareSingle As Windows.Forms.TabPage
+    Friend WithEvents btnTBAddCode As Windows.Forms.Button
+    Friend WithEvents lblTBNet As Windows.Forms.Label
+    Friend WithEvents txtTBNet As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtTBCredit As DrateTix.FMerge_NumberBox
+    Friend WithEvents btnMapAdd As Windows.Forms.Button
+    Friend WithEvents cboMappingSort As DrateTix.FMerge_LookUp
+    Friend WithEvents lblMappingSort As Windows.Forms.Label
+    Friend WithEvents dgvMappingDetail As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents bpnlLevel2 As VbPowerPack.BlendPanel
+    Friend WithEvents dgvLevel2Detail As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents chkL2ExpectedValue As Windows.Forms.CheckBox
+    Friend WithEvents chkL2NetVar As Windows.Forms.CheckBox
+    Friend WithEvents chkL2VarZero As Windows.Forms.CheckBox
+    Friend WithEvents dgvLevel2 As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblLevel2Line As Windows.Forms.Label
+    Friend WithEvents lblLevel2 As Windows.Forms.Label
+    Friend WithEvents bpnlLevel3 As VbPowerPack.BlendPanel
+    Friend WithEvents dgvLevel3Detail As DrateTix.FMerge_DataGridViewEntry
+End Class

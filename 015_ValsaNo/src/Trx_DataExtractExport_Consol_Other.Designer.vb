@@ -1,0 +1,498 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Trx_DataExtractExport_Consol_Other
+    Inherits bsFormSingle
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.cboRptGrpEntity2 = New DrateTix.FMerge_LookUp
+        Me.cboRptGrpEntity1 = New DrateTix.FMerge_LookUp
+        Me.lblRptGrpEntity1 = New System.Windows.Forms.Label
+        Me.lblRptGrpEntity2 = New System.Windows.Forms.Label
+        Me.cboFromPeriod = New DrateTix.FMerge_LookUp
+        Me.lblFromPeriod = New System.Windows.Forms.Label
+        Me.lblFilterOptionLine = New System.Windows.Forms.Label
+        Me.lblSelectPeriod = New System.Windows.Forms.Label
+        Me.btnBrowse = New System.Windows.Forms.Button
+        Me.txtExportLocation = New DrateTix.FMerge_TextBox
+        Me.lblExportLocation = New System.Windows.Forms.Label
+        Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog
+        Me.ProgressBar = New System.Windows.Forms.ProgressBar
+        Me.cboTemplatePack = New DrateTix.FMerge_LookUp
+        Me.lblTemplatePack = New System.Windows.Forms.Label
+        Me.dgvSetup = New DrateTix.FMerge_DataGridViewEntry(Me.components)
+        Me.lblPercentage = New System.Windows.Forms.Label
+        Me.chkIgnoreValidate = New System.Windows.Forms.CheckBox
+        Me.chkSaveUponClosing = New FMergeControl.FMerge_CheckBoxThm
+        Me.cboBudgetRptGrpEntity2 = New DrateTix.FMerge_LookUp
+        Me.cboBudgetRptGrpEntity1 = New DrateTix.FMerge_LookUp
+        Me.lblBudgetRptGrpEntity1 = New System.Windows.Forms.Label
+        Me.lblBudgetRptGrpEntity2 = New System.Windows.Forms.Label
+        Me.btnSetDefaultDir = New System.Windows.Forms.Button
+        Me.bpnlBsForm.SuspendLayout()
+        CType(Me.dgvSetup, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Controls.Add(Me.btnSetDefaultDir)
+        Me.bpnlBsForm.Controls.Add(Me.cboBudgetRptGrpEntity2)
+        Me.bpnlBsForm.Controls.Add(Me.cboBudgetRptGrpEntity1)
+        Me.bpnlBsForm.Controls.Add(Me.lblBudgetRptGrpEntity1)
+        Me.bpnlBsForm.Controls.Add(Me.lblBudgetRptGrpEntity2)
+        Me.bpnlBsForm.Controls.Add(Me.chkSaveUponClosing)
+        Me.bpnlBsForm.Controls.Add(Me.chkIgnoreValidate)
+        Me.bpnlBsForm.Controls.Add(Me.lblPercentage)
+        Me.bpnlBsForm.Controls.Add(Me.dgvSetup)
+        Me.bpnlBsForm.Controls.Add(Me.cboTemplatePack)
+        Me.bpnlBsForm.Controls.Add(Me.lblTemplatePack)
+        Me.bpnlBsForm.Controls.Add(Me.ProgressBar)
+        Me.bpnlBsForm.Controls.Add(Me.btnBrowse)
+        Me.bpnlBsForm.Controls.Add(Me.txtExportLocation)
+        Me.bpnlBsForm.Controls.Add(Me.lblExportLocation)
+        Me.bpnlBsForm.Controls.Add(Me.cboRptGrpEntity2)
+        Me.bpnlBsForm.Controls.Add(Me.cboRptGrpEntity1)
+        Me.bpnlBsForm.Controls.Add(Me.lblRptGrpEntity1)
+        Me.bpnlBsForm.Controls.Add(Me.lblRptGrpEntity2)
+        Me.bpnlBsForm.Controls.Add(Me.cboFromPeriod)
+        Me.bpnlBsForm.Controls.Add(Me.lblFromPeriod)
+        Me.bpnlBsForm.Controls.Add(Me.lblFilterOptionLine)
+        Me.bpnlBsForm.Controls.Add(Me.lblSelectPeriod)
+        Me.bpnlBsForm.Size = New System.Drawing.Size(814, 546)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblSelectPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblFilterOptionLine, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblFromPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboFromPeriod, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblRptGrpEntity2, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblRptGrpEntity1, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboRptGrpEntity1, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboRptGrpEntity2, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblExportLocation, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.txtExportLocation, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.btnBrowse, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.ProgressBar, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblTemplatePack, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboTemplatePack, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.dgvSetup, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblPercentage, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkIgnoreValidate, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.chkSaveUponClosing, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblBudgetRptGrpEntity2, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.lblBudgetRptGrpEntity1, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboBudgetRptGrpEntity1, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.cboBudgetRptGrpEntity2, 0)
+        Me.bpnlBsForm.Controls.SetChildIndex(Me.btnSetDefaultDir, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.ShowExportButton = False
+        Me.tlbBsForm.ShowGenerateButton = False
+        Me.tlbBsForm.ShowImportButton = False
+        Me.tlbBsForm.ShowPrintButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(814, 27)
+        Me.tlbBsForm.TabIndex = 24
+        '
+        'cboRptGrpEntity2
+        '
+        Me.cboRptGrpEntity2.AddFormDescription = Nothing
+        Me.cboRptGrpEntity2.AddFormName = Nothing
+        Me.cboRptGrpEntity2.AllowTextValidating = True
+        Me.cboRptGrpEntity2.assemblyName = Nothing
+        Me.cboRptGrpEntity2.BackColor = System.Drawing.Color.Transparent
+        Me.cboRptGrpEntity2.ConnectionString = Nothing
+        Me.cboRptGrpEntity2.DataType = DrateTix.FMerge_LookUp.intDataType.ALL
+        Me.cboRptGrpEntity2.DecimalPoint = 0
+        Me.cboRptGrpEntity2.IncludeField = Nothing
+        Me.cboRptGrpEntity2.IncludeID = False
+        Me.cboRptGrpEntity2.Location = New System.Drawing.Point(208, 111)
+        Me.cboRptGrpEntity2.LookupDataBinding = Nothing
+        Me.cboRptGrpEntity2.MaxLength = Nothing
+        Me.cboRptGrpEntity2.Name = "cboRptGrpEntity2"
+        Me.cboRptGrpEntity2.OrderBy = Nothing
+        Me.cboRptGrpEntity2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
+        Me.cboRptGrpEntity2.ReturnValue = Nothing
+        Me.cboRptGrpEntity2.RowsPerPage = 0
+        Me.cboRptGrpEntity2.SetQuerry = Nothing
+        Me.cboRptGrpEntity2.Size = New System.Drawing.Size(250, 21)
+        Me.cboRptGrpEntity2.StarRankingField = Nothing
+        Me.cboRptGrpEntity2.TabIndex = 8
+        Me.cboRptGrpEntity2.WhereClause = Nothing
+        '
+        'cboRptGrpEntity1
+        '
+        Me.cboRptGrpEntity1.AddFormDescription = Nothing
+        Me.cboRptGrpEntity1.AddFormName = Nothing
+        Me.cboRptGrpEntity1.AllowTextValidating = True
+        Me.cboRptGrpEntity1.assemblyName = Nothing
+        Me.cboRptGrpEntity1.BackColor = System.Drawing.Color.Transparent
+        Me.cboRptGrpEntity1.ConnectionString = Nothing
+        Me.cboRptGrpEntity1.DataType = DrateTix.FMerge_LookUp.intDataType.ALL
+        Me.cboRptGrpEntity1.DecimalPoint = 0
+        Me.cboRptGrpEntity1.IncludeField = Nothing
+        Me.cboRptGrpEntity1.IncludeID = False
+        Me.cboRptGrpEntity1.Location = New System.Drawing.Point(208, 85)
+        Me.cboRptGrpEntity1.LookupDataBinding = Nothing
+        Me.cboRptGrpEntity1.MaxLength = Nothing
+        Me.cboRptGrpEntity1.Name = "cboRptGrpEntity1"
+        Me.cboRptGrpEntity1.OrderBy = Nothing
+        Me.cboRptGrpEntity1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
+        Me.cboRptGrpEntity1.ReturnValue = Nothing
+        Me.cboRptGrpEntity1.RowsPerPage = 0
+        Me.cboRptGrpEntity1.SetQuerry = Nothing
+        Me.cboRptGrpEntity1.Size = New System.Drawing.Size(250, 21)
+        Me.cboRptGrpEntity1.StarRankingField = Nothing
+        Me.cboRptGrpEntity1.TabIndex = 6
+        Me.cboRptGrpEntity1.WhereClause = Nothing
+        '
+        'lblRptGrpEntity1
+        '
+        Me.lblRptGrpEntity1.AutoSize = True
+        Me.lblRptGrpEntity1.BackColor = System.Drawing.Color.Transparent
+        Me.lblRptGrpEntity1.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblRptGrpEntity1.Location = New System.Drawing.Point(18, 87)
+        Me.lblRptGrpEntity1.Name = "lblRptGrpEntity1"
+        Me.lblRptGrpEntity1.Size = New System.Drawing.Size(146, 15)
+        Me.lblRptGrpEntity1.TabIndex = 5
+        Me.lblRptGrpEntity1.Text = "Reporting Group / Entity 1"
+        '
+        'lblRptGrpEntity2
+        '
+        Me.lblRptGrpEntity2.AutoSize = True
+        Me.lblRptGrpEntity2.BackColor = System.Drawing.Color.Transparent
+        Me.lblRptGrpEntity2.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblRptGrpEntity2.Location = New System.Drawing.Point(18, 115)
+        Me.lblRptGrpEntity2.Name = "lblRptGrpEntity2"
+        Me.lblRptGrpEntity2.Size = New System.Drawing.Size(146, 15)
+        Me.lblRptGrpEntity2.TabIndex = 7
+        Me.lblRptGrpEntity2.Text = "Reporting Group / Entity 2"
+        '
+        'cboFromPeriod
+        '
+        Me.cboFromPeriod.AddFormDescription = Nothing
+        Me.cboFromPeriod.AddFormName = Nothing
+        Me.cboFromPeriod.AllowTextValidating = True
+        Me.cboFromPeriod.assemblyName = Nothing
+        Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.cboFromPeriod.ConnectionString = Nothing
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.ALL
+        Me.cboFromPeriod.DecimalPoint = 0
+        Me.cboFromPeriod.IncludeField = Nothing
+        Me.cboFromPeriod.IncludeID = False
+        Me.cboFromPeriod.Location = New System.Drawing.Point(208, 59)
+        Me.cboFromPeriod.LookupDataBinding = Nothing
+        Me.cboFromPeriod.MaxLength = Nothing
+        Me.cboFromPeriod.Name = "cboFromPeriod"
+        Me.cboFromPeriod.OrderBy = Nothing
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Enquiry
+        Me.cboFromPeriod.ReturnValue = Nothing
+        Me.cboFromPeriod.RowsPerPage = 0
+        Me.cboFromPeriod.SetQuerry = Nothing
+        Me.cboFromPeriod.Size = New System.Drawing.Size(250, 21)
+        Me.cboFromPeriod.StarRankingField = Nothing
+        Me.cboFromPeriod.TabIndex = 4
+        Me.cboFromPeriod.WhereClause = Nothing
+        '
+        'lblFromPeriod
+        '
+        Me.lblFromPeriod.AutoSize = True
+        Me.lblFromPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.lblFromPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblFromPeriod.Location = New System.Drawing.Point(18, 63)
+        Me.lblFromPeriod.Name = "lblFromPeriod"
+        Me.lblFromPeriod.Size = New System.Drawing.Size(43, 15)
+        Me.lblFromPeriod.TabIndex = 3
+        Me.lblFromPeriod.Text = "Period"
+        '
+        'lblFilterOptionLine
+        '
+        Me.lblFilterOptionLine.AutoSize = True
+        Me.lblFilterOptionLine.BackColor = System.Drawing.Color.Transparent
+        Me.lblFilterOptionLine.ForeColor = System.Drawing.Color.Gray
+        Me.lblFilterOptionLine.Location = New System.Drawing.Point(124, 36)
+        Me.lblFilterOptionLine.Name = "lblFilterOptionLine"
+        Me.lblFilterOptionLine.Size = New System.Drawing.Size(679, 13)
+        Me.lblFilterOptionLine.TabIndex = 2
+        Me.lblFilterOptionLine.Text = "________________________________________________________________________________" & _
+            "________________________________" & vbCrLf
+        '
+        'lblSelectPeriod
+        '
+        Me.lblSelectPeriod.AutoSize = True
+        Me.lblSelectPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.lblSelectPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
+        Me.lblSelectPeriod.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.lblSelectPeriod.Location = New System.Drawing.Point(12, 36)
+        Me.lblSelectPeriod.Name = "lblSelectPeriod"
+        Me.lblSelectPeriod.Size = New System.Drawing.Size(106, 15)
+        Me.lblSelectPeriod.TabIndex = 1
+        Me.lblSelectPeriod.Text = "Filtering Option"
+        '
+        'btnBrowse
+        '
+        Me.btnBrowse.Location = New System.Drawing.Point(682, 213)
+        Me.btnBrowse.Name = "btnBrowse"
+        Me.btnBrowse.Size = New System.Drawing.Size(30, 23)
+        Me.btnBrowse.TabIndex = 18
+        Me.btnBrowse.Text = "..."
+        Me.btnBrowse.UseVisualStyleBackColor = True
+        '
+        'txtExportLocation
+        '
+        Me.txtExportLocation.BackColor = System.Drawing.Color.WhiteSmoke
+        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.text
+        Me.txtExportLocation.Enabled = False
+        Me.txtExportLocation.Location = New System.Drawing.Point(208, 215)
+        Me.txtExportLocation.Name = "txtExportLocation"
+        Me.txtExportLocation.Size = New System.Drawing.Size(460, 20)
+        Me.txtExportLocation.TabIndex = 17
+        '
+        'lblExportLocation
+        '
+        Me.lblExportLocation.AutoSize = True
+        Me.lblExportLocation.BackColor = System.Drawing.Color.Transparent
+        Me.lblExportLocation.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblExportLocation.Location = New System.Drawing.Point(18, 219)
+        Me.lblExportLocation.Name = "lblExportLocation"
+        Me.lblExportLocation.Size = New System.Drawing.Size(87, 15)
+        Me.lblExportLocation.TabIndex = 16
+        Me.lblExportLocation.Text = "Excel Location"
+        '
+        'OpenFileDialog
+        '
+        Me.OpenFileDialog.DefaultExt = "xls"
+        '
+        'ProgressBar
+        '
+        Me.ProgressBar.Location = New System.Drawing.Point(12, 485)
+        Me.ProgressBar.Name = "ProgressBar"
+        Me.ProgressBar.Size = New System.Drawing.Size(740, 23)
+        Me.ProgressBar.TabIndex = 21
+        '
+        'cboTemplatePack
+        '
+        Me.cboTemplatePack.AddFormDescription = Nothing
+        Me.cboTemplatePack.AddFormName = Nothing
+        Me.cboTemplatePack.AllowTextValidating = True
+        Me.cboTemplatePack.assemblyName = Nothing
+        Me.cboTemplatePack.BackColor = System.Drawing.Color.Transparent
+        Me.cboTemplatePack.ConnectionString = Nothing
+        Me.cboTemplatePack.DataType = DrateTix.FMerge_LookUp.intDataType.ALL
+        Me.cboTemplatePack.DecimalPoint = 0
+        Me.cboTemplatePack.IncludeField = Nothing
+        Me.cboTemplatePack.IncludeID = False
+        Me.cboTemplatePack.Location = New System.Drawing.Point(208, 189)
+        Me.cboTemplatePack.LookupDataBinding = Nothing
+        Me.cboTemplatePack.MaxLength = Nothing
+        Me.cboTemplatePack.Name = "cboTemplatePack"
+        Me.cboTemplatePack.OrderBy = Nothing
+        Me.cboTemplatePack.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
+        Me.cboTemplatePack.ReturnValue = Nothing
+        Me.cboTemplatePack.RowsPerPage = 0
+        Me.cboTemplatePack.SetQuerry = Nothing
+        Me.cboTemplatePack.Size = New System.Drawing.Size(250, 21)
+        Me.cboTemplatePack.StarRankingField = Nothing
+        Me.cboTemplatePack.TabIndex = 14
+        Me.cboTemplatePack.WhereClause = Nothing
+        '
+        'lblTemplatePack
+        '
+        Me.lblTemplatePack.AutoSize = True
+        Me.lblTemplatePack.BackColor = System.Drawing.Color.Transparent
+        Me.lblTemplatePack.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblTemplatePack.Location = New System.Drawing.Point(18, 192)
+        Me.lblTemplatePack.Name = "lblTemplatePack"
+        Me.lblTemplatePack.Size = New System.Drawing.Size(89, 15)
+        Me.lblTemplatePack.TabIndex = 13
+        Me.lblTemplatePack.Text = "Template Pack"
+        '
+        'dgvSetup
+        '
+        Me.dgvSetup.AllowUserToDeleteRows = False
+        Me.dgvSetup.AllowUserToResizeColumns = False
+        Me.dgvSetup.AllowUserToResizeRows = False
+        Me.dgvSetup.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.dgvSetup.BackgroundColor = System.Drawing.Color.White
+        Me.dgvSetup.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvSetup.DataGridContextMenu = False
+        Me.dgvSetup.Location = New System.Drawing.Point(14, 244)
+        Me.dgvSetup.Name = "dgvSetup"
+        Me.dgvSetup.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
+        Me.dgvSetup.Size = New System.Drawing.Size(786, 235)
+        Me.dgvSetup.TabIndex = 20
+        '
+        'lblPercentage
+        '
+        Me.lblPercentage.BackColor = System.Drawing.Color.Transparent
+        Me.lblPercentage.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
+        Me.lblPercentage.ForeColor = System.Drawing.Color.Black
+        Me.lblPercentage.Location = New System.Drawing.Point(758, 487)
+        Me.lblPercentage.Name = "lblPercentage"
+        Me.lblPercentage.Size = New System.Drawing.Size(45, 21)
+        Me.lblPercentage.TabIndex = 22
+        Me.lblPercentage.Text = "100%"
+        Me.lblPercentage.TextAlign = System.Drawing.ContentAlignment.TopRight
+        '
+        'chkIgnoreValidate
+        '
+        Me.chkIgnoreValidate.AutoSize = True
+        Me.chkIgnoreValidate.BackColor = System.Drawing.Color.Transparent
+        Me.chkIgnoreValidate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkIgnoreValidate.Location = New System.Drawing.Point(485, 191)
+        Me.chkIgnoreValidate.Name = "chkIgnoreValidate"
+        Me.chkIgnoreValidate.Size = New System.Drawing.Size(201, 19)
+        Me.chkIgnoreValidate.TabIndex = 15
+        Me.chkIgnoreValidate.Text = "Do not validate Excel Worksheet"
+        Me.chkIgnoreValidate.UseVisualStyleBackColor = False
+        '
+        'chkSaveUponClosing
+        '
+        Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
+        Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
+        Me.chkSaveUponClosing.CheckAlign = CType(16, FMergeControl.FMerge_CheckBoxThm.Align)
+        Me.chkSaveUponClosing.Checked = False
+        Me.chkSaveUponClosing.GradientMode = CType(0, FMergeControl.LinearGradientMode)
+        Me.chkSaveUponClosing.LabelText = "[Check Box Description]"
+        Me.chkSaveUponClosing.Location = New System.Drawing.Point(4, 515)
+        Me.chkSaveUponClosing.Name = "chkSaveUponClosing"
+        Me.chkSaveUponClosing.Size = New System.Drawing.Size(164, 27)
+        Me.chkSaveUponClosing.TabIndex = 23
+        Me.chkSaveUponClosing.UseVisualStyleBackColor = False
+        '
+        'cboBudgetRptGrpEntity2
+        '
+        Me.cboBudgetRptGrpEntity2.AddFormDescription = Nothing
+        Me.cboBudgetRptGrpEntity2.AddFormName = Nothing
+        Me.cboBudgetRptGrpEntity2.AllowTextValidating = True
+        Me.cboBudgetRptGrpEntity2.assemblyName = Nothing
+        Me.cboBudgetRptGrpEntity2.BackColor = System.Drawing.Color.Transparent
+        Me.cboBudgetRptGrpEntity2.ConnectionString = Nothing
+        Me.cboBudgetRptGrpEntity2.DataType = DrateTix.FMerge_LookUp.intDataType.ALL
+        Me.cboBudgetRptGrpEntity2.DecimalPoint = 0
+        Me.cboBudgetRptGrpEntity2.IncludeField = Nothing
+        Me.cboBudgetRptGrpEntity2.IncludeID = False
+        Me.cboBudgetRptGrpEntity2.Location = New System.Drawing.Point(208, 163)
+        Me.cboBudgetRptGrpEntity2.LookupDataBinding = Nothing
+        Me.cboBudgetRptGrpEntity2.MaxLength = Nothing
+        Me.cboBudgetRptGrpEntity2.Name = "cboBudgetRptGrpEntity2"
+        Me.cboBudgetRptGrpEntity2.OrderBy = Nothing
+        Me.cboBudgetRptGrpEntity2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
+        Me.cboBudgetRptGrpEntity2.ReturnValue = Nothing
+        Me.cboBudgetRptGrpEntity2.RowsPerPage = 0
+        Me.cboBudgetRptGrpEntity2.SetQuerry = Nothing
+        Me.cboBudgetRptGrpEntity2.Size = New System.Drawing.Size(250, 21)
+        Me.cboBudgetRptGrpEntity2.StarRankingField = Nothing
+        Me.cboBudgetRptGrpEntity2.TabIndex = 12
+        Me.cboBudgetRptGrpEntity2.WhereClause = Nothing
+        '
+        'cboBudgetRptGrpEntity1
+        '
+        Me.cboBudgetRptGrpEntity1.AddFormDescription = Nothing
+        Me.cboBudgetRptGrpEntity1.AddFormName = Nothing
+        Me.cboBudgetRptGrpEntity1.AllowTextValidating = True
+        Me.cboBudgetRptGrpEntity1.assemblyName = Nothing
+        Me.cboBudgetRptGrpEntity1.BackColor = System.Drawing.Color.Transparent
+        Me.cboBudgetRptGrpEntity1.ConnectionString = Nothing
+        Me.cboBudgetRptGrpEntity1.DataType = DrateTix.FMerge_LookUp.intDataType.ALL
+        Me.cboBudgetRptGrpEntity1.DecimalPoint = 0
+        Me.cboBudgetRptGrpEntity1.IncludeField = Nothing
+        Me.cboBudgetRptGrpEntity1.IncludeID = False
+        Me.cboBudgetRptGrpEntity1.Location = New System.Drawing.Point(208, 137)
+        Me.cboBudgetRptGrpEntity1.LookupDataBinding = Nothing
+        Me.cboBudgetRptGrpEntity1.MaxLength = Nothing
+        Me.cboBudgetRptGrpEntity1.Name = "cboBudgetRptGrpEntity1"
+        Me.cboBudgetRptGrpEntity1.OrderBy = Nothing
+        Me.cboBudgetRptGrpEntity1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
+        Me.cboBudgetRptGrpEntity1.ReturnValue = Nothing
+        Me.cboBudgetRptGrpEntity1.RowsPerPage = 0
+        Me.cboBudgetRptGrpEntity1.SetQuerry = Nothing
+        Me.cboBudgetRptGrpEntity1.Size = New System.Drawing.Size(250, 21)
+        Me.cboBudgetRptGrpEntity1.StarRankingField = Nothing
+        Me.cboBudgetRptGrpEntity1.TabIndex = 10
+        Me.cboBudgetRptGrpEntity1.WhereClause = Nothing
+        '
+        'lblBudgetRptGrpEntity1
+        '
+        Me.lblBudgetRptGrpEntity1.AutoSize = True
+        Me.lblBudgetRptGrpEntity1.BackColor = System.Drawing.Color.Transparent
+        Me.lblBudgetRptGrpEntity1.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblBudgetRptGrpEntity1.Location = New System.Drawing.Point(18, 140)
+        Me.lblBudgetRptGrpEntity1.Name = "lblBudgetRptGrpEntity1"
+        Me.lblBudgetRptGrpEntity1.Size = New System.Drawing.Size(188, 15)
+        Me.lblBudgetRptGrpEntity1.TabIndex = 9
+        Me.lblBudgetRptGrpEntity1.Text = "Budget Reporting Group / Entity 1"
+        '
+        'lblBudgetRptGrpEntity2
+        '
+        Me.lblBudgetRptGrpEntity2.AutoSize = True
+        Me.lblBudgetRptGrpEntity2.BackColor = System.Drawing.Color.Transparent
+        Me.lblBudgetRptGrpEntity2.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblBudgetRptGrpEntity2.Location = New System.Drawing.Point(18, 166)
+        Me.lblBudgetRptGrpEntity2.Name = "lblBudgetRptGrpEntity2"
+        Me.lblBudgetRptGrpEntity2.Size = New System.Drawing.Size(188, 15)
+        Me.lblBudgetRptGrpEntity2.TabIndex = 11
+        Me.lblBudgetRptGrpEntity2.Text = "Budget Reporting Group / Entity 2"
+        '
+        'btnSetDefaultDir
+        '
+        Me.btnSetDefaultDir.Location = New System.Drawing.Point(716, 213)
+        Me.btnSetDefaultDir.Name = "btnSetDefaultDir"
+        Me.btnSetDefaultDir.Size = New System.Drawing.Size(85, 23)
+        Me.btnSetDefaultDir.TabIndex = 19
+        Me.btnSetDefaultDir.Text = "Set As Default"
+        Me.btnSetDefaultDir.UseVisualStyleBackColor = True
+        '
+        'Trx_DataExtractExport_Consol_Other
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.SystemColors.Control
+        Me.ClientSize = New System.Drawing.Size(814, 546)
+        Me.Name = "Trx_DataExtractExport_Consol_Other"
+        Me.Text = "Trx_DataExtractExport_Consol_Other"
+        Me.bpnlBsForm.ResumeLayout(False)
+        Me.bpnlBsForm.PerformLayout()
+        CType(Me.dgvSetup, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents cboRptGrpEntity2 As DrateTix.FMerge_LookUp
+    Friend WithEvents cboRptGrpEntity1 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblRptGrpEntity1 As System.Windows.Forms.Label
+    Friend WithEvents lblRptGrpEntity2 As System.Windows.Forms.Label
+    Friend WithEvents cboFromPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents lblFromPeriod As System.Windows.Forms.Label
+    Friend WithEvents lblFilterOptionLine As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriod As System.Windows.Forms.Label
+    Friend WithEvents btnBrowse As System.Windows.Forms.Button
+    Friend WithEvents txtExportLocation As DrateTix.FMerge_TextBox
+    Friend WithEvents lblExportLocation As System.Windows.Forms.Label
+    Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents ProgressBar As System.Windows.Forms.ProgressBar
+    Friend WithEvents cboTemplatePack As DrateTix.FMerge_LookUp
+    Friend WithEvents lblTemplatePack As System.Windows.Forms.Label
+    Friend WithEvents dgvSetup As DrateTix.FMerge_DataGridViewEntry
+    Public WithEvents lblPercentage As System.Windows.Forms.Label
+    Friend WithEvents chkIgnoreValidate As System.Windows.Forms.CheckBox
+    Public WithEvents chkSaveUponClosing As FMergeControl.FMerge_CheckBoxThm
+    Friend WithEvents cboBudgetRptGrpEntity2 As DrateTix.FMerge_LookUp
+    Friend WithEvents cboBudgetRptGrpEntity1 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblBudgetRptGrpEntity1 As System.Windows.Forms.Label
+    Friend WithEvents lblBudgetRptGrpEntity2 As System.Windows.Forms.Label
+    Friend WithEvents btnSetDefaultDir As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,586 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Trx_RJE_Batch
+    Inherits ValsaNo.bsForm
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle
+        Me.lblAggregateCode2 = New System.Windows.Forms.Label
+        Me.txtAggregateCode2 = New DrateTix.FMerge_TextBox
+        Me.lblBatch = New System.Windows.Forms.Label
+        Me.cboBatch = New DrateTix.FMerge_LookUp
+        Me.lblPeriod = New System.Windows.Forms.Label
+        Me.cboPeriod = New DrateTix.FMerge_LookUp
+        Me.chkShowAll = New System.Windows.Forms.CheckBox
+        Me.ChkAll = New System.Windows.Forms.CheckBox
+        Me.lblDetail = New System.Windows.Forms.Label
+        Me.lblDetailLine = New System.Windows.Forms.Label
+        Me.dgResult = New DrateTix.FMerge_DataGridViewEntry(Me.components)
+        Me.cboEntity = New DrateTix.FMerge_LookUp
+        Me.lblEntity = New System.Windows.Forms.Label
+        Me.dgvDetails = New DrateTix.FMerge_DataGridViewEntry(Me.components)
+        Me.chkReclassType = New System.Windows.Forms.CheckBox
+        Me.chkAutoReversal = New System.Windows.Forms.CheckBox
+        Me.chkReminder = New System.Windows.Forms.CheckBox
+        Me.chkIsGroup = New System.Windows.Forms.CheckBox
+        Me.lblGroup = New System.Windows.Forms.Label
+        Me.cboGroup = New DrateTix.FMerge_LookUp
+        Me.lblAllocateSegmentLine = New System.Windows.Forms.Label
+        Me.lblAllocateSegment = New System.Windows.Forms.Label
+        Me.cboGrpAllocateSegment = New DrateTix.FMerge_LookUp
+        Me.lblGrpAllocateSegment = New System.Windows.Forms.Label
+        Me.cboEntityAllocateSegment = New DrateTix.FMerge_LookUp
+        Me.lblEntityAllocateSegment = New System.Windows.Forms.Label
+        Me.tabInfomation.SuspendLayout()
+        Me.tabpSummary.SuspendLayout()
+        Me.tabpDetails.SuspendLayout()
+        Me.bpnlTabPage.SuspendLayout()
+        Me.bpnlBsForm.SuspendLayout()
+        CType(Me.dgResult, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.dgvDetails, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'tabInfomation
+        '
+        Me.tabInfomation.Size = New System.Drawing.Size(959, 577)
+        '
+        'tabpSummary
+        '
+        Me.tabpSummary.Size = New System.Drawing.Size(951, 551)
+        '
+        'tabpDetails
+        '
+        Me.tabpDetails.Size = New System.Drawing.Size(951, 551)
+        '
+        'bpnlTabPage
+        '
+        Me.bpnlTabPage.Controls.Add(Me.dgvDetails)
+        Me.bpnlTabPage.Controls.Add(Me.cboEntityAllocateSegment)
+        Me.bpnlTabPage.Controls.Add(Me.lblEntityAllocateSegment)
+        Me.bpnlTabPage.Controls.Add(Me.cboGrpAllocateSegment)
+        Me.bpnlTabPage.Controls.Add(Me.lblGrpAllocateSegment)
+        Me.bpnlTabPage.Controls.Add(Me.lblAllocateSegmentLine)
+        Me.bpnlTabPage.Controls.Add(Me.lblAllocateSegment)
+        Me.bpnlTabPage.Controls.Add(Me.chkReclassType)
+        Me.bpnlTabPage.Controls.Add(Me.chkAutoReversal)
+        Me.bpnlTabPage.Controls.Add(Me.chkReminder)
+        Me.bpnlTabPage.Controls.Add(Me.dgResult)
+        Me.bpnlTabPage.Controls.Add(Me.cboEntity)
+        Me.bpnlTabPage.Controls.Add(Me.lblEntity)
+        Me.bpnlTabPage.Controls.Add(Me.lblDetailLine)
+        Me.bpnlTabPage.Controls.Add(Me.chkShowAll)
+        Me.bpnlTabPage.Controls.Add(Me.ChkAll)
+        Me.bpnlTabPage.Controls.Add(Me.lblDetail)
+        Me.bpnlTabPage.Controls.Add(Me.lblAggregateCode2)
+        Me.bpnlTabPage.Controls.Add(Me.txtAggregateCode2)
+        Me.bpnlTabPage.Controls.Add(Me.lblBatch)
+        Me.bpnlTabPage.Controls.Add(Me.cboBatch)
+        Me.bpnlTabPage.Controls.Add(Me.lblPeriod)
+        Me.bpnlTabPage.Controls.Add(Me.cboPeriod)
+        Me.bpnlTabPage.Controls.Add(Me.cboGroup)
+        Me.bpnlTabPage.Controls.Add(Me.lblGroup)
+        Me.bpnlTabPage.Controls.Add(Me.chkIsGroup)
+        Me.bpnlTabPage.Size = New System.Drawing.Size(945, 545)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.chkIsGroup, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblGroup, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboGroup, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboPeriod, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblPeriod, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboBatch, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblBatch, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtAggregateCode2, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblAggregateCode2, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblDetail, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.ChkAll, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.chkShowAll, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblDetailLine, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblEntity, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboEntity, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.dgResult, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.chkReminder, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.chkAutoReversal, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.chkReclassType, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblAllocateSegment, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblAllocateSegmentLine, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblGrpAllocateSegment, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboGrpAllocateSegment, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblEntityAllocateSegment, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboEntityAllocateSegment, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.dgvDetails, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.ShowDownButton = False
+        Me.tlbBsForm.ShowProcessButton = True
+        Me.tlbBsForm.ShowUpButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(945, 25)
+        Me.tlbBsForm.TabIndex = 27
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Size = New System.Drawing.Size(959, 577)
+        '
+        'dgvSummary
+        '
+        Me.dgvSummary.Size = New System.Drawing.Size(945, 545)
+        '
+        'lblAggregateCode2
+        '
+        Me.lblAggregateCode2.AutoSize = True
+        Me.lblAggregateCode2.BackColor = System.Drawing.Color.Transparent
+        Me.lblAggregateCode2.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblAggregateCode2.Location = New System.Drawing.Point(482, 63)
+        Me.lblAggregateCode2.Name = "lblAggregateCode2"
+        Me.lblAggregateCode2.Size = New System.Drawing.Size(105, 15)
+        Me.lblAggregateCode2.TabIndex = 11
+        Me.lblAggregateCode2.Text = "Aggregate Code 2"
+        '
+        'txtAggregateCode2
+        '
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
+        Me.txtAggregateCode2.Location = New System.Drawing.Point(627, 61)
+        Me.txtAggregateCode2.MaxLength = 100
+        Me.txtAggregateCode2.Name = "txtAggregateCode2"
+        Me.txtAggregateCode2.Size = New System.Drawing.Size(280, 20)
+        Me.txtAggregateCode2.TabIndex = 12
+        Me.txtAggregateCode2.Tag = ""
+        '
+        'lblBatch
+        '
+        Me.lblBatch.AutoSize = True
+        Me.lblBatch.BackColor = System.Drawing.Color.Transparent
+        Me.lblBatch.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblBatch.Location = New System.Drawing.Point(7, 39)
+        Me.lblBatch.Name = "lblBatch"
+        Me.lblBatch.Size = New System.Drawing.Size(103, 15)
+        Me.lblBatch.TabIndex = 1
+        Me.lblBatch.Text = "Batch Description"
+        '
+        'cboBatch
+        '
+        Me.cboBatch.AddFormDescription = ""
+        Me.cboBatch.AddFormName = ""
+        Me.cboBatch.AllowTextValidating = False
+        Me.cboBatch.assemblyName = ""
+        Me.cboBatch.BackColor = System.Drawing.Color.Transparent
+        Me.cboBatch.ConnectionString = Nothing
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboBatch.DecimalPoint = 0
+        Me.cboBatch.IncludeField = Nothing
+        Me.cboBatch.IncludeID = False
+        Me.cboBatch.Location = New System.Drawing.Point(135, 35)
+        Me.cboBatch.LookupDataBinding = Nothing
+        Me.cboBatch.MaxLength = Nothing
+        Me.cboBatch.Name = "cboBatch"
+        Me.cboBatch.OrderBy = Nothing
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SelectedIndexChange
+        Me.cboBatch.ReturnValue = Nothing
+        Me.cboBatch.RowsPerPage = 0
+        Me.cboBatch.SetQuerry = Nothing
+        Me.cboBatch.Size = New System.Drawing.Size(324, 21)
+        Me.cboBatch.StarRankingField = Nothing
+        Me.cboBatch.TabIndex = 2
+        Me.cboBatch.WhereClause = Nothing
+        '
+        'lblPeriod
+        '
+        Me.lblPeriod.AutoSize = True
+        Me.lblPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.lblPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPeriod.Location = New System.Drawing.Point(482, 39)
+        Me.lblPeriod.Name = "lblPeriod"
+        Me.lblPeriod.Size = New System.Drawing.Size(43, 15)
+        Me.lblPeriod.TabIndex = 9
+        Me.lblPeriod.Text = "Period"
+        '
+        'cboPeriod
+        '
+        Me.cboPeriod.AddFormDescription = "Financial Period"
+        Me.cboPeriod.AddFormName = "M_FinancialSetup"
+        Me.cboPeriod.AllowTextValidating = True
+        Me.cboPeriod.assemblyName = "ObreRix"
+        Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.cboPeriod.ConnectionString = Nothing
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboPeriod.DecimalPoint = 0
+        Me.cboPeriod.IncludeField = Nothing
+        Me.cboPeriod.IncludeID = False
+        Me.cboPeriod.Location = New System.Drawing.Point(627, 35)
+        Me.cboPeriod.LookupDataBinding = Nothing
+        Me.cboPeriod.MaxLength = Nothing
+        Me.cboPeriod.Name = "cboPeriod"
+        Me.cboPeriod.OrderBy = Nothing
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ComboBox
+        Me.cboPeriod.ReturnValue = Nothing
+        Me.cboPeriod.RowsPerPage = 0
+        Me.cboPeriod.SetQuerry = Nothing
+        Me.cboPeriod.Size = New System.Drawing.Size(280, 21)
+        Me.cboPeriod.StarRankingField = Nothing
+        Me.cboPeriod.TabIndex = 10
+        Me.cboPeriod.WhereClause = Nothing
+        '
+        'chkShowAll
+        '
+        Me.chkShowAll.AutoSize = True
+        Me.chkShowAll.BackColor = System.Drawing.Color.Transparent
+        Me.chkShowAll.Location = New System.Drawing.Point(856, 148)
+        Me.chkShowAll.Name = "chkShowAll"
+        Me.chkShowAll.Size = New System.Drawing.Size(73, 17)
+        Me.chkShowAll.TabIndex = 19
+        Me.chkShowAll.Text = "Select All "
+        Me.chkShowAll.UseVisualStyleBackColor = False
+        '
+        'ChkAll
+        '
+        Me.ChkAll.AutoSize = True
+        Me.ChkAll.BackColor = System.Drawing.Color.Transparent
+        Me.ChkAll.Location = New System.Drawing.Point(773, 148)
+        Me.ChkAll.Name = "ChkAll"
+        Me.ChkAll.Size = New System.Drawing.Size(67, 17)
+        Me.ChkAll.TabIndex = 18
+        Me.ChkAll.Text = "Show All"
+        Me.ChkAll.UseVisualStyleBackColor = False
+        '
+        'lblDetail
+        '
+        Me.lblDetail.AutoSize = True
+        Me.lblDetail.BackColor = System.Drawing.Color.Transparent
+        Me.lblDetail.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblDetail.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.lblDetail.Location = New System.Drawing.Point(4, 147)
+        Me.lblDetail.Name = "lblDetail"
+        Me.lblDetail.Size = New System.Drawing.Size(52, 15)
+        Me.lblDetail.TabIndex = 16
+        Me.lblDetail.Text = "Details"
+        '
+        'lblDetailLine
+        '
+        Me.lblDetailLine.AutoSize = True
+        Me.lblDetailLine.ForeColor = System.Drawing.Color.Gray
+        Me.lblDetailLine.Location = New System.Drawing.Point(59, 148)
+        Me.lblDetailLine.Name = "lblDetailLine"
+        Me.lblDetailLine.Size = New System.Drawing.Size(709, 13)
+        Me.lblDetailLine.TabIndex = 17
+        Me.lblDetailLine.Text = "_____________________________________________________________________________________________________________________"
+        '
+        'dgResult
+        '
+        Me.dgResult.AllowUserToAddRows = False
+        Me.dgResult.AllowUserToDeleteRows = False
+        Me.dgResult.AllowUserToResizeColumns = False
+        Me.dgResult.AllowUserToResizeRows = False
+        Me.dgResult.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.dgResult.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
+        Me.dgResult.BackgroundColor = System.Drawing.Color.White
+        Me.dgResult.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgResult.DataGridContextMenu = False
+        Me.dgResult.Location = New System.Drawing.Point(10, 254)
+        Me.dgResult.MultiSelect = False
+        Me.dgResult.Name = "dgResult"
+        Me.dgResult.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
+        Me.dgResult.Size = New System.Drawing.Size(914, 122)
+        Me.dgResult.TabIndex = 26
+        Me.dgResult.TabStop = False
+        '
+        'cboEntity
+        '
+        Me.cboEntity.AddFormDescription = Nothing
+        Me.cboEntity.AddFormName = Nothing
+        Me.cboEntity.AllowTextValidating = True
+        Me.cboEntity.assemblyName = Nothing
+        Me.cboEntity.BackColor = System.Drawing.Color.Transparent
+        Me.cboEntity.ConnectionString = Nothing
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboEntity.DecimalPoint = 0
+        Me.cboEntity.IncludeField = Nothing
+        Me.cboEntity.IncludeID = False
+        Me.cboEntity.Location = New System.Drawing.Point(83, 222)
+        Me.cboEntity.LookupDataBinding = Nothing
+        Me.cboEntity.MaxLength = Nothing
+        Me.cboEntity.Name = "cboEntity"
+        Me.cboEntity.OrderBy = Nothing
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SelectedIndexChange
+        Me.cboEntity.ReturnValue = Nothing
+        Me.cboEntity.RowsPerPage = 0
+        Me.cboEntity.SetQuerry = Nothing
+        Me.cboEntity.Size = New System.Drawing.Size(153, 21)
+        Me.cboEntity.StarRankingField = Nothing
+        Me.cboEntity.TabIndex = 25
+        Me.cboEntity.TabStop = False
+        Me.cboEntity.WhereClause = Nothing
+        '
+        'lblEntity
+        '
+        Me.lblEntity.AutoSize = True
+        Me.lblEntity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblEntity.Location = New System.Drawing.Point(11, 224)
+        Me.lblEntity.Name = "lblEntity"
+        Me.lblEntity.Size = New System.Drawing.Size(36, 15)
+        Me.lblEntity.TabIndex = 24
+        Me.lblEntity.Text = "Entity"
+        '
+        'dgvDetails
+        '
+        Me.dgvDetails.AllowUserToAddRows = False
+        Me.dgvDetails.AllowUserToDeleteRows = False
+        Me.dgvDetails.AllowUserToResizeColumns = False
+        Me.dgvDetails.AllowUserToResizeRows = False
+        Me.dgvDetails.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.dgvDetails.BackgroundColor = System.Drawing.Color.White
+        Me.dgvDetails.CellBorderStyle = System.Windows.Forms.DataGridViewCellBorderStyle.Raised
+        Me.dgvDetails.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvDetails.DataGridContextMenu = False
+        Me.dgvDetails.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnEnter
+        Me.dgvDetails.Location = New System.Drawing.Point(5, 172)
+        Me.dgvDetails.MultiSelect = False
+        Me.dgvDetails.Name = "dgvDetails"
+        DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle2.BackColor = System.Drawing.Color.LightSteelBlue
+        DataGridViewCellStyle2.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle2.ForeColor = System.Drawing.SystemColors.WindowText
+        DataGridViewCellStyle2.SelectionBackColor = System.Drawing.Color.LightSteelBlue
+        DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgvDetails.RowHeadersDefaultCellStyle = DataGridViewCellStyle2
+        Me.dgvDetails.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
+        Me.dgvDetails.Size = New System.Drawing.Size(927, 370)
+        Me.dgvDetails.TabIndex = 20
+        '
+        'chkReclassType
+        '
+        Me.chkReclassType.AutoSize = True
+        Me.chkReclassType.Location = New System.Drawing.Point(629, 109)
+        Me.chkReclassType.Name = "chkReclassType"
+        Me.chkReclassType.Size = New System.Drawing.Size(292, 17)
+        Me.chkReclassType.TabIndex = 15
+        Me.chkReclassType.Text = "Auto Reversal 2 (Without posting P/L items to acc profit)"
+        Me.chkReclassType.UseVisualStyleBackColor = True
+        '
+        'chkAutoReversal
+        '
+        Me.chkAutoReversal.AutoSize = True
+        Me.chkAutoReversal.Location = New System.Drawing.Point(629, 90)
+        Me.chkAutoReversal.Name = "chkAutoReversal"
+        Me.chkAutoReversal.Size = New System.Drawing.Size(303, 17)
+        Me.chkAutoReversal.TabIndex = 14
+        Me.chkAutoReversal.Text = "Auto Reversal 1 (Posting P/L items to acc profit in next FY)"
+        Me.chkAutoReversal.UseVisualStyleBackColor = True
+        '
+        'chkReminder
+        '
+        Me.chkReminder.AutoSize = True
+        Me.chkReminder.Location = New System.Drawing.Point(485, 109)
+        Me.chkReminder.Name = "chkReminder"
+        Me.chkReminder.Size = New System.Drawing.Size(116, 17)
+        Me.chkReminder.TabIndex = 13
+        Me.chkReminder.Text = "Reversal Reminder"
+        Me.chkReminder.UseVisualStyleBackColor = True
+        '
+        'chkIsGroup
+        '
+        Me.chkIsGroup.AutoSize = True
+        Me.chkIsGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkIsGroup.Location = New System.Drawing.Point(299, 202)
+        Me.chkIsGroup.Name = "chkIsGroup"
+        Me.chkIsGroup.Size = New System.Drawing.Size(72, 19)
+        Me.chkIsGroup.TabIndex = 23
+        Me.chkIsGroup.TabStop = False
+        Me.chkIsGroup.Text = "Is Group"
+        Me.chkIsGroup.UseVisualStyleBackColor = True
+        '
+        'lblGroup
+        '
+        Me.lblGroup.AutoSize = True
+        Me.lblGroup.Location = New System.Drawing.Point(11, 203)
+        Me.lblGroup.Name = "lblGroup"
+        Me.lblGroup.Size = New System.Drawing.Size(66, 13)
+        Me.lblGroup.TabIndex = 21
+        Me.lblGroup.Text = "Investing Co"
+        Me.lblGroup.UseWaitCursor = True
+        '
+        'cboGroup
+        '
+        Me.cboGroup.AddFormDescription = Nothing
+        Me.cboGroup.AddFormName = Nothing
+        Me.cboGroup.AllowTextValidating = True
+        Me.cboGroup.assemblyName = Nothing
+        Me.cboGroup.BackColor = System.Drawing.Color.Transparent
+        Me.cboGroup.ConnectionString = Nothing
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboGroup.DecimalPoint = 0
+        Me.cboGroup.IncludeField = Nothing
+        Me.cboGroup.IncludeID = False
+        Me.cboGroup.Location = New System.Drawing.Point(83, 200)
+        Me.cboGroup.LookupDataBinding = Nothing
+        Me.cboGroup.MaxLength = Nothing
+        Me.cboGroup.Name = "cboGroup"
+        Me.cboGroup.OrderBy = Nothing
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SelectedIndexChange
+        Me.cboGroup.ReturnValue = Nothing
+        Me.cboGroup.RowsPerPage = 0
+        Me.cboGroup.SetQuerry = Nothing
+        Me.cboGroup.Size = New System.Drawing.Size(192, 21)
+        Me.cboGroup.StarRankingField = Nothing
+        Me.cboGroup.TabIndex = 22
+        Me.cboGroup.WhereClause = Nothing
+        '
+        'lblAllocateSegmentLine
+        '
+        Me.lblAllocateSegmentLine.AutoSize = True
+        Me.lblAllocateSegmentLine.ForeColor = System.Drawing.Color.Gray
+        Me.lblAllocateSegmentLine.Location = New System.Drawing.Point(142, 66)
+        Me.lblAllocateSegmentLine.Name = "lblAllocateSegmentLine"
+        Me.lblAllocateSegmentLine.Size = New System.Drawing.Size(331, 13)
+        Me.lblAllocateSegmentLine.TabIndex = 4
+        Me.lblAllocateSegmentLine.Text = "______________________________________________________"
+        '
+        'lblAllocateSegment
+        '
+        Me.lblAllocateSegment.AutoSize = True
+        Me.lblAllocateSegment.BackColor = System.Drawing.Color.Transparent
+        Me.lblAllocateSegment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblAllocateSegment.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.lblAllocateSegment.Location = New System.Drawing.Point(4, 65)
+        Me.lblAllocateSegment.Name = "lblAllocateSegment"
+        Me.lblAllocateSegment.Size = New System.Drawing.Size(131, 15)
+        Me.lblAllocateSegment.TabIndex = 3
+        Me.lblAllocateSegment.Text = "Segment Allocation"
+        '
+        'cboGrpAllocateSegment
+        '
+        Me.cboGrpAllocateSegment.AddFormDescription = ""
+        Me.cboGrpAllocateSegment.AddFormName = ""
+        Me.cboGrpAllocateSegment.AllowTextValidating = True
+        Me.cboGrpAllocateSegment.assemblyName = ""
+        Me.cboGrpAllocateSegment.BackColor = System.Drawing.Color.Transparent
+        Me.cboGrpAllocateSegment.ConnectionString = Nothing
+        Me.cboGrpAllocateSegment.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboGrpAllocateSegment.DecimalPoint = 0
+        Me.cboGrpAllocateSegment.IncludeField = Nothing
+        Me.cboGrpAllocateSegment.IncludeID = False
+        Me.cboGrpAllocateSegment.Location = New System.Drawing.Point(135, 88)
+        Me.cboGrpAllocateSegment.LookupDataBinding = Nothing
+        Me.cboGrpAllocateSegment.MaxLength = Nothing
+        Me.cboGrpAllocateSegment.Name = "cboGrpAllocateSegment"
+        Me.cboGrpAllocateSegment.OrderBy = Nothing
+        Me.cboGrpAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SelectedIndexChange
+        Me.cboGrpAllocateSegment.ReturnValue = Nothing
+        Me.cboGrpAllocateSegment.RowsPerPage = 0
+        Me.cboGrpAllocateSegment.SetQuerry = Nothing
+        Me.cboGrpAllocateSegment.Size = New System.Drawing.Size(324, 21)
+        Me.cboGrpAllocateSegment.StarRankingField = Nothing
+        Me.cboGrpAllocateSegment.TabIndex = 6
+        Me.cboGrpAllocateSegment.WhereClause = Nothing
+        '
+        'lblGrpAllocateSegment
+        '
+        Me.lblGrpAllocateSegment.AutoSize = True
+        Me.lblGrpAllocateSegment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblGrpAllocateSegment.Location = New System.Drawing.Point(7, 91)
+        Me.lblGrpAllocateSegment.Name = "lblGrpAllocateSegment"
+        Me.lblGrpAllocateSegment.Size = New System.Drawing.Size(85, 15)
+        Me.lblGrpAllocateSegment.TabIndex = 2
+        Me.lblGrpAllocateSegment.Text = "Group Journal"
+        '
+        'cboEntityAllocateSegment
+        '
+        Me.cboEntityAllocateSegment.AddFormDescription = ""
+        Me.cboEntityAllocateSegment.AddFormName = ""
+        Me.cboEntityAllocateSegment.AllowTextValidating = True
+        Me.cboEntityAllocateSegment.assemblyName = ""
+        Me.cboEntityAllocateSegment.BackColor = System.Drawing.Color.Transparent
+        Me.cboEntityAllocateSegment.ConnectionString = Nothing
+        Me.cboEntityAllocateSegment.DataType = DrateTix.FMerge_LookUp.intDataType.String
+        Me.cboEntityAllocateSegment.DecimalPoint = 0
+        Me.cboEntityAllocateSegment.Enabled = False
+        Me.cboEntityAllocateSegment.IncludeField = Nothing
+        Me.cboEntityAllocateSegment.IncludeID = False
+        Me.cboEntityAllocateSegment.Location = New System.Drawing.Point(135, 115)
+        Me.cboEntityAllocateSegment.LookupDataBinding = Nothing
+        Me.cboEntityAllocateSegment.MaxLength = Nothing
+        Me.cboEntityAllocateSegment.Name = "cboEntityAllocateSegment"
+        Me.cboEntityAllocateSegment.OrderBy = Nothing
+        Me.cboEntityAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SelectedIndexChange
+        Me.cboEntityAllocateSegment.ReturnValue = Nothing
+        Me.cboEntityAllocateSegment.RowsPerPage = 0
+        Me.cboEntityAllocateSegment.SetQuerry = Nothing
+        Me.cboEntityAllocateSegment.Size = New System.Drawing.Size(324, 21)
+        Me.cboEntityAllocateSegment.StarRankingField = Nothing
+        Me.cboEntityAllocateSegment.TabIndex = 8
+        Me.cboEntityAllocateSegment.WhereClause = Nothing
+        '
+        'lblEntityAllocateSegment
+        '
+        Me.lblEntityAllocateSegment.AutoSize = True
+        Me.lblEntityAllocateSegment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblEntityAllocateSegment.Location = New System.Drawing.Point(7, 118)
+        Me.lblEntityAllocateSegment.Name = "lblEntityAllocateSegment"
+        Me.lblEntityAllocateSegment.Size = New System.Drawing.Size(80, 15)
+        Me.lblEntityAllocateSegment.TabIndex = 7
+        Me.lblEntityAllocateSegment.Text = "Entity Journal"
+        '
+        'Trx_RJE_Batch
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(959, 577)
+        Me.Name = "Trx_RJE_Batch"
+        Me.Text = "Trx_RJE_Batch"
+        Me.tabInfomation.ResumeLayout(False)
+        Me.tabpSummary.ResumeLayout(False)
+        Me.tabpDetails.ResumeLayout(False)
+        Me.bpnlTabPage.ResumeLayout(False)
+        Me.bpnlTabPage.PerformLayout()
+        Me.bpnlBsForm.ResumeLayout(False)
+        CType(Me.dgResult, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.dgvDetails, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents lblAggregateCode2 As System.Windows.Forms.Label
+    Friend WithEvents txtAggregateCode2 As DrateTix.FMerge_TextBox
+    Friend WithEvents lblBatch As System.Windows.Forms.Label
+    Friend WithEvents cboBatch As DrateTix.FMerge_LookUp
+    Friend WithEvents lblPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents chkShowAll As System.Windows.Forms.CheckBox
+    Friend WithEvents ChkAll As System.Windows.Forms.CheckBox
+    Friend WithEvents lblDetail As System.Windows.Forms.Label
+    Friend WithEvents lblDetailLine As System.Windows.Forms.Label
+    Friend WithEvents dgResult As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents dgvDetails As DrateTix.FMerge_DataGridViewEntry
+    Public WithEvents chkReclassType As System.Windows.Forms.CheckBox
+    Public WithEvents chkAutoReversal As System.Windows.Forms.CheckBox
+    Public WithEvents chkReminder As System.Windows.Forms.CheckBox
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
+    Friend WithEvents lblGroup As System.Windows.Forms.Label
+    Friend WithEvents chkIsGroup As System.Windows.Forms.CheckBox
+    Friend WithEvents lblAllocateSegmentLine As System.Windows.Forms.Label
+    Friend WithEvents lblAllocateSegment As System.Windows.Forms.Label
+    Friend WithEvents cboGrpAllocateSegment As DrateTix.FMerge_LookUp
+    Friend WithEvents lblGrpAllocateSegment As System.Windows.Forms.Label
+    Friend WithEvents cboEntityAllocateSegment As DrateTix.FMerge_LookUp
+    Friend WithEvents lblEntityAllocateSegment As System.Windows.Forms.Label
+End Class

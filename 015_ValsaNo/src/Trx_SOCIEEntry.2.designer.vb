@@ -1,0 +1,55 @@
+Partial Class Trx_SOCIEEntry
+    Inherits ValsaNo.bsForm
+
+    Friend WithEvents tabpOCITranx As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlOCITranx As VbPowerPack.BlendPanel
+    Friend WithEvents tabpSOCIETranx As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlSOCIETranx As VbPowerPack.BlendPanel
+    Friend WithEvents tabpPYAdj As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlPYAdj As VbPowerPack.BlendPanel
+    Friend WithEvents tbpReconciliation As System.Windows.Forms.TabPage
+    Friend WithEvents BlendPanel4 As VbPowerPack.BlendPanel
+    Public WithEvents tabSOCIEInput As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlReconciliation As VbPowerPack.BlendPanel
+    Friend WithEvents bpnlTrans As VbPowerPack.BlendPanel
+    Friend WithEvents bpnlIncomeExpenditure As VbPowerPack.BlendPanel
+    Friend WithEvents BlendPanel6 As VbPowerPack.BlendPanel
+    Friend WithEvents bpnlIncDec As VbPowerPack.BlendPanel
+    Friend WithEvents dgvOCITranx As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents txtOCITranxTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblOCITranxTotal As System.Windows.Forms.Label
+    Friend WithEvents dgvSOCIETranx As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents txtSOCIETranxTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblSOCIETranxTotal As System.Windows.Forms.Label
+    Friend WithEvents txtPYAdjTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblPYAdjTotal As System.Windows.Forms.Label
+    Friend WithEvents dgvPYAdj As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblBalanceBF As System.Windows.Forms.Label
+    Friend WithEvents txtTotalBalBF As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtVariance As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblVariance As System.Windows.Forms.Label
+    Friend WithEvents lblBalanCF As System.Windows.Forms.Label
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
+    Friend WithEvents lblGroup As System.Windows.Forms.Label
+    Friend WithEvents cboSubCat As DrateTix.FMerge_LookUp
+    Friend WithEvents lblSubCategory As System.Windows.Forms.Label
+    Friend WithEvents cboMainCat As DrateTix.FMerge_LookUp
+    Friend WithEvents lblMainCategory As System.Windows.Forms.Label
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents lblPeriod As System.Windows.Forms.Label
+    Friend WithEvents lblSubCat As System.Windows.Forms.Label
+    Friend WithEvents lblTotal As System.Windows.Forms.Label
+    Friend WithEvents lblJournalEntry As System.Windows.Forms.Label
+    Friend WithEvents txtTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtForexCurrentJournalEntries As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtForexReconTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtForexVariance As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtForexTBEndPeriod As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtForexJournalEntries As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtBalanceCF As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtReconTotal As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblEndTotal As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,712 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class W_BatchMinorityInterestShareofProfit
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.bpnlBsForm = New VbPowerPack.BlendPanel()
+        Me.tabInfomation = New System.Windows.Forms.TabControl()
+        Me.tabpSummary = New System.Windows.Forms.TabPage()
+        Me.dgvSummary = New DrateTix.FMerge_DataGridView_Ext()
+        Me.tabpDetails = New System.Windows.Forms.TabPage()
+        Me.bpnlTabPage = New VbPowerPack.BlendPanel()
+        Me.dgvDetails = New DrateTix.FMerge_DataGridViewEntry(Me.components)
+        Me.Label2 = New System.Windows.Forms.Label()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.lblMIBalance = New System.Windows.Forms.Label()
+        Me.txtMIBalance = New DrateTix.FMerge_TextBox()
+        Me.txtTotalCredit = New DrateTix.FMerge_TextBox()
+        Me.txtTotalDebit = New DrateTix.FMerge_TextBox()
+        Me.dgResult = New DrateTix.FMerge_DataGridViewEntry(Me.components)
+        Me.cboMI_BS = New DrateTix.FMerge_LookUp()
+        Me.Label63 = New System.Windows.Forms.Label()
+        Me.cboMI_PL = New DrateTix.FMerge_LookUp()
+        Me.Label61 = New System.Windows.Forms.Label()
+        Me.lblPercentageShareholding = New System.Windows.Forms.Label()
+        Me.cboPercentageShareholding = New DrateTix.FMerge_LookUp()
+        Me.chkIsGroup = New System.Windows.Forms.CheckBox()
+        Me.cboEntity = New DrateTix.FMerge_LookUp()
+        Me.Label22 = New System.Windows.Forms.Label()
+        Me.cboGroup = New DrateTix.FMerge_LookUp()
+        Me.lblEntity = New System.Windows.Forms.Label()
+        Me.pnlHeaderInfo = New System.Windows.Forms.Panel()
+        Me.ChkAll = New System.Windows.Forms.CheckBox()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.txtAggregate = New DrateTix.FMerge_TextBox()
+        Me.chkrestrict = New System.Windows.Forms.CheckBox()
+        Me.Label3 = New System.Windows.Forms.Label()
+        Me.cboBatch = New DrateTix.FMerge_LookUp()
+        Me.chkShowAll = New System.Windows.Forms.CheckBox()
+        Me.Label5 = New System.Windows.Forms.Label()
+        Me.lblPeriod = New System.Windows.Forms.Label()
+        Me.cboPeriod = New DrateTix.FMerge_LookUp()
+        Me.ShapeContainer1 = New Microsoft.VisualBasic.PowerPacks.ShapeContainer()
+        Me.LineShape1 = New Microsoft.VisualBasic.PowerPacks.LineShape()
+        Me.tlbBsForm = New DrateTix.FMerge_Toolbar()
+        Me.bpnlBsForm.SuspendLayout()
+        Me.tabInfomation.SuspendLayout()
+        Me.tabpSummary.SuspendLayout()
+        Me.tabpDetails.SuspendLayout()
+        Me.bpnlTabPage.SuspendLayout()
+        CType(Me.dgvDetails, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.dgResult, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.pnlHeaderInfo.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Blend = New VbPowerPack.BlendFill(VbPowerPack.BlendStyle.Vertical, System.Drawing.SystemColors.InactiveCaption, System.Drawing.SystemColors.Window)
+        Me.bpnlBsForm.Controls.Add(Me.tabInfomation)
+        Me.bpnlBsForm.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.bpnlBsForm.Location = New System.Drawing.Point(0, 0)
+        Me.bpnlBsForm.Name = "bpnlBsForm"
+        Me.bpnlBsForm.Size = New System.Drawing.Size(984, 581)
+        Me.bpnlBsForm.TabIndex = 4
+        '
+        'tabInfomation
+        '
+        Me.tabInfomation.Controls.Add(Me.tabpSummary)
+        Me.tabInfomation.Controls.Add(Me.tabpDetails)
+        Me.tabInfomation.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.tabInfomation.Location = New System.Drawing.Point(0, 0)
+        Me.tabInfomation.Name = "tabInfomation"
+        Me.tabInfomation.SelectedIndex = 0
+        Me.tabInfomation.Size = New System.Drawing.Size(984, 581)
+        Me.tabInfomation.TabIndex = 2
+        '
+        'tabpSummary
+        '
+        Me.tabpSummary.Controls.Add(Me.dgvSummary)
+        Me.tabpSummary.Location = New System.Drawing.Point(4, 22)
+        Me.tabpSummary.Name = "tabpSummary"
+        Me.tabpSummary.Padding = New System.Windows.Forms.Padding(3)
+        Me.tabpSummary.Size = New System.Drawing.Size(976, 555)
+        Me.tabpSummary.TabIndex = 0
+        Me.tabpSummary.Text = "Summary"
+        Me.tabpSummary.UseVisualStyleBackColor = True
+        '
+        'dgvSummary
+        '
+        Me.dgvSummary.AddFormDescription = "Base Form"
+        Me.dgvSummary.AddFormName = "Base Form"
+        Me.dgvSummary.BackColor = System.Drawing.SystemColors.Control
+        Me.dgvSummary.DGVRowSelectionColor = System.Drawing.Color.RoyalBlue
+        Me.dgvSummary.DGVTitle = "Base Form"
+        Me.dgvSummary.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.dgvSummary.Location = New System.Drawing.Point(3, 3)
+        Me.dgvSummary.Name = "dgvSummary"
+        Me.dgvSummary.Size = New System.Drawing.Size(970, 549)
+        Me.dgvSummary.TabIndex = 0
+        '
+        'tabpDetails
+        '
+        Me.tabpDetails.Controls.Add(Me.bpnlTabPage)
+        Me.tabpDetails.Location = New System.Drawing.Point(4, 22)
+        Me.tabpDetails.Name = "tabpDetails"
+        Me.tabpDetails.Padding = New System.Windows.Forms.Padding(3)
+        Me.tabpDetails.Size = New System.Drawing.Size(976, 555)
+        Me.tabpDetails.TabIndex = 1
+        Me.tabpDetails.Text = "Details"
+        Me.tabpDetails.UseVisualStyleBackColor = True
+        '
+        'bpnlTabPage
+        '
+        Me.bpnlTabPage.Blend = New VbPowerPack.BlendFill(VbPowerPack.BlendStyle.Vertical, System.Drawing.SystemColors.InactiveCaption, System.Drawing.SystemColors.Window)
+        Me.bpnlTabPage.Controls.Add(Me.dgvDetails)
+        Me.bpnlTabPage.Controls.Add(Me.Label2)
+        Me.bpnlTabPage.Controls.Add(Me.Label1)
+        Me.bpnlTabPage.Controls.Add(Me.lblMIBalance)
+        Me.bpnlTabPage.Controls.Add(Me.txtMIBalance)
+        Me.bpnlTabPage.Controls.Add(Me.txtTotalCredit)
+        Me.bpnlTabPage.Controls.Add(Me.txtTotalDebit)
+        Me.bpnlTabPage.Controls.Add(Me.dgResult)
+        Me.bpnlTabPage.Controls.Add(Me.cboMI_BS)
+        Me.bpnlTabPage.Controls.Add(Me.Label63)
+        Me.bpnlTabPage.Controls.Add(Me.cboMI_PL)
+        Me.bpnlTabPage.Controls.Add(Me.Label61)
+        Me.bpnlTabPage.Controls.Add(Me.lblPercentageShareholding)
+        Me.bpnlTabPage.Controls.Add(Me.cboPercentageShareholding)
+        Me.bpnlTabPage.Controls.Add(Me.chkIsGroup)
+        Me.bpnlTabPage.Controls.Add(Me.cboEntity)
+        Me.bpnlTabPage.Controls.Add(Me.Label22)
+        Me.bpnlTabPage.Controls.Add(Me.cboGroup)
+        Me.bpnlTabPage.Controls.Add(Me.lblEntity)
+        Me.bpnlTabPage.Controls.Add(Me.pnlHeaderInfo)
+        Me.bpnlTabPage.Controls.Add(Me.tlbBsForm)
+        Me.bpnlTabPage.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.bpnlTabPage.Location = New System.Drawing.Point(3, 3)
+        Me.bpnlTabPage.Name = "bpnlTabPage"
+        Me.bpnlTabPage.Size = New System.Drawing.Size(970, 549)
+        Me.bpnlTabPage.TabIndex = 1
+        '
+        'dgvDetails
+        '
+        Me.dgvDetails.AllowUserToAddRows = False
+        Me.dgvDetails.AllowUserToDeleteRows = False
+        Me.dgvDetails.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.dgvDetails.BackgroundColor = System.Drawing.Color.White
+        Me.dgvDetails.CellBorderStyle = System.Windows.Forms.DataGridViewCellBorderStyle.Raised
+        Me.dgvDetails.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvDetails.DataGridContextMenu = True
+        Me.dgvDetails.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnEnter
+        Me.dgvDetails.Location = New System.Drawing.Point(3, 121)
+        Me.dgvDetails.MultiSelect = False
+        Me.dgvDetails.Name = "dgvDetails"
+        Me.dgvDetails.RowHeadersWidth = 15
+        Me.dgvDetails.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
+        Me.dgvDetails.Size = New System.Drawing.Size(958, 426)
+        Me.dgvDetails.TabIndex = 11
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(280, 204)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(34, 13)
+        Me.Label2.TabIndex = 227
+        Me.Label2.Text = "Credit"
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(280, 181)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(32, 13)
+        Me.Label1.TabIndex = 226
+        Me.Label1.Text = "Debit"
+        '
+        'lblMIBalance
+        '
+        Me.lblMIBalance.AutoSize = True
+        Me.lblMIBalance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblMIBalance.Location = New System.Drawing.Point(463, 179)
+        Me.lblMIBalance.Name = "lblMIBalance"
+        Me.lblMIBalance.Size = New System.Drawing.Size(184, 15)
+        Me.lblMIBalance.TabIndex = 224
+        Me.lblMIBalance.Text = "Current Minority Interest Balance"
+        '
+        'txtMIBalance
+        '
+        Me.txtMIBalance.BackColor = System.Drawing.Color.White
+        Me.txtMIBalance.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtMIBalance.Enabled = False
+        Me.txtMIBalance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtMIBalance.Location = New System.Drawing.Point(657, 176)
+        Me.txtMIBalance.Name = "txtMIBalance"
+        Me.txtMIBalance.ReadOnly = True
+        Me.txtMIBalance.Size = New System.Drawing.Size(165, 21)
+        Me.txtMIBalance.TabIndex = 225
+        '
+        'txtTotalCredit
+        '
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtTotalCredit.Enabled = False
+        Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtTotalCredit.Location = New System.Drawing.Point(321, 201)
+        Me.txtTotalCredit.Name = "txtTotalCredit"
+        Me.txtTotalCredit.Size = New System.Drawing.Size(132, 21)
+        Me.txtTotalCredit.TabIndex = 223
+        '
+        'txtTotalDebit
+        '
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtTotalDebit.Enabled = False
+        Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtTotalDebit.Location = New System.Drawing.Point(322, 176)
+        Me.txtTotalDebit.Name = "txtTotalDebit"
+        Me.txtTotalDebit.Size = New System.Drawing.Size(132, 21)
+        Me.txtTotalDebit.TabIndex = 222
+        '
+        'dgResult
+        '
+        Me.dgResult.AllowUserToAddRows = False
+        Me.dgResult.AllowUserToDeleteRows = False
+        Me.dgResult.AllowUserToResizeColumns = False
+        Me.dgResult.AllowUserToResizeRows = False
+        Me.dgResult.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.dgResult.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
+        Me.dgResult.BackgroundColor = System.Drawing.Color.White
+        Me.dgResult.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgResult.DataGridContextMenu = False
+        Me.dgResult.Location = New System.Drawing.Point(5, 228)
+        Me.dgResult.MultiSelect = False
+        Me.dgResult.Name = "dgResult"
+        Me.dgResult.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
+        Me.dgResult.Size = New System.Drawing.Size(956, 122)
+        Me.dgResult.TabIndex = 221
+        '
+        'cboMI_BS
+        '
+        Me.cboMI_BS.AddFormDescription = Nothing
+        Me.cboMI_BS.AddFormName = Nothing
+        Me.cboMI_BS.AllowTextValidating = True
+        Me.cboMI_BS.assemblyName = Nothing
+        Me.cboMI_BS.BackColor = System.Drawing.Color.Transparent
+        Me.cboMI_BS.ConnectionString = Nothing
+        Me.cboMI_BS.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboMI_BS.DecimalPoint = 0
+        Me.cboMI_BS.IncludeField = Nothing
+        Me.cboMI_BS.IncludeID = False
+        Me.cboMI_BS.Location = New System.Drawing.Point(124, 200)
+        Me.cboMI_BS.LookupDataBinding = Nothing
+        Me.cboMI_BS.MaxLength = Nothing
+        Me.cboMI_BS.Name = "cboMI_BS"
+        Me.cboMI_BS.OrderBy = Nothing
+        Me.cboMI_BS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboMI_BS.ReturnValue = Nothing
+        Me.cboMI_BS.RowsPerPage = 0
+        Me.cboMI_BS.SetQuerry = Nothing
+        Me.cboMI_BS.Size = New System.Drawing.Size(150, 21)
+        Me.cboMI_BS.StarRankingField = Nothing
+        Me.cboMI_BS.TabIndex = 220
+        Me.cboMI_BS.WhereClause = Nothing
+        '
+        'Label63
+        '
+        Me.Label63.AutoSize = True
+        Me.Label63.Location = New System.Drawing.Point(15, 201)
+        Me.Label63.Name = "Label63"
+        Me.Label63.Size = New System.Drawing.Size(104, 13)
+        Me.Label63.TabIndex = 219
+        Me.Label63.Text = "Minority Interest (BS)"
+        '
+        'cboMI_PL
+        '
+        Me.cboMI_PL.AddFormDescription = Nothing
+        Me.cboMI_PL.AddFormName = Nothing
+        Me.cboMI_PL.AllowTextValidating = True
+        Me.cboMI_PL.assemblyName = Nothing
+        Me.cboMI_PL.BackColor = System.Drawing.Color.Transparent
+        Me.cboMI_PL.ConnectionString = Nothing
+        Me.cboMI_PL.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboMI_PL.DecimalPoint = 0
+        Me.cboMI_PL.IncludeField = Nothing
+        Me.cboMI_PL.IncludeID = False
+        Me.cboMI_PL.Location = New System.Drawing.Point(124, 176)
+        Me.cboMI_PL.LookupDataBinding = Nothing
+        Me.cboMI_PL.MaxLength = Nothing
+        Me.cboMI_PL.Name = "cboMI_PL"
+        Me.cboMI_PL.OrderBy = Nothing
+        Me.cboMI_PL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboMI_PL.ReturnValue = Nothing
+        Me.cboMI_PL.RowsPerPage = 0
+        Me.cboMI_PL.SetQuerry = Nothing
+        Me.cboMI_PL.Size = New System.Drawing.Size(150, 21)
+        Me.cboMI_PL.StarRankingField = Nothing
+        Me.cboMI_PL.TabIndex = 218
+        Me.cboMI_PL.WhereClause = Nothing
+        '
+        'Label61
+        '
+        Me.Label61.AutoSize = True
+        Me.Label61.Location = New System.Drawing.Point(15, 181)
+        Me.Label61.Name = "Label61"
+        Me.Label61.Size = New System.Drawing.Size(103, 13)
+        Me.Label61.TabIndex = 217
+        Me.Label61.Text = "Minority Interest (PL)"
+        '
+        'lblPercentageShareholding
+        '
+        Me.lblPercentageShareholding.AutoSize = True
+        Me.lblPercentageShareholding.Location = New System.Drawing.Point(280, 151)
+        Me.lblPercentageShareholding.Name = "lblPercentageShareholding"
+        Me.lblPercentageShareholding.Size = New System.Drawing.Size(92, 13)
+        Me.lblPercentageShareholding.TabIndex = 210
+        Me.lblPercentageShareholding.Text = "% of Shareholding"
+        '
+        'cboPercentageShareholding
+        '
+        Me.cboPercentageShareholding.AddFormDescription = "Entity"
+        Me.cboPercentageShareholding.AddFormName = "M_Entity"
+        Me.cboPercentageShareholding.AllowTextValidating = True
+        Me.cboPercentageShareholding.assemblyName = "ObreRix"
+        Me.cboPercentageShareholding.BackColor = System.Drawing.Color.Transparent
+        Me.cboPercentageShareholding.ConnectionString = Nothing
+        Me.cboPercentageShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboPercentageShareholding.DecimalPoint = 0
+        Me.cboPercentageShareholding.IncludeField = Nothing
+        Me.cboPercentageShareholding.IncludeID = False
+        Me.cboPercentageShareholding.Location = New System.Drawing.Point(378, 148)
+        Me.cboPercentageShareholding.LookupDataBinding = Nothing
+        Me.cboPercentageShareholding.MaxLength = Nothing
+        Me.cboPercentageShareholding.Name = "cboPercentageShareholding"
+        Me.cboPercentageShareholding.OrderBy = Nothing
+        Me.cboPercentageShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboPercentageShareholding.ReturnValue = Nothing
+        Me.cboPercentageShareholding.RowsPerPage = 0
+        Me.cboPercentageShareholding.SetQuerry = Nothing
+        Me.cboPercentageShareholding.Size = New System.Drawing.Size(131, 21)
+        Me.cboPercentageShareholding.StarRankingField = Nothing
+        Me.cboPercentageShareholding.TabIndex = 209
+        Me.cboPercentageShareholding.WhereClause = Nothing
+        '
+        'chkIsGroup
+        '
+        Me.chkIsGroup.AutoSize = True
+        Me.chkIsGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkIsGroup.Location = New System.Drawing.Point(280, 129)
+        Me.chkIsGroup.Name = "chkIsGroup"
+        Me.chkIsGroup.Size = New System.Drawing.Size(72, 19)
+        Me.chkIsGroup.TabIndex = 185
+        Me.chkIsGroup.TabStop = False
+        Me.chkIsGroup.Text = "Is Group"
+        Me.chkIsGroup.UseVisualStyleBackColor = True
+        '
+        'cboEntity
+        '
+        Me.cboEntity.AddFormDescription = "Entity"
+        Me.cboEntity.AddFormName = "M_Entity"
+        Me.cboEntity.AllowTextValidating = True
+        Me.cboEntity.assemblyName = "ObreRix"
+        Me.cboEntity.BackColor = System.Drawing.Color.Transparent
+        Me.cboEntity.ConnectionString = Nothing
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboEntity.DecimalPoint = 0
+        Me.cboEntity.IncludeField = Nothing
+        Me.cboEntity.IncludeID = False
+        Me.cboEntity.Location = New System.Drawing.Point(52, 127)
+        Me.cboEntity.LookupDataBinding = Nothing
+        Me.cboEntity.MaxLength = Nothing
+        Me.cboEntity.Name = "cboEntity"
+        Me.cboEntity.OrderBy = Nothing
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboEntity.ReturnValue = Nothing
+        Me.cboEntity.RowsPerPage = 0
+        Me.cboEntity.SetQuerry = Nothing
+        Me.cboEntity.Size = New System.Drawing.Size(222, 21)
+        Me.cboEntity.StarRankingField = Nothing
+        Me.cboEntity.TabIndex = 184
+        Me.cboEntity.WhereClause = Nothing
+        '
+        'Label22
+        '
+        Me.Label22.AutoSize = True
+        Me.Label22.Location = New System.Drawing.Point(10, 156)
+        Me.Label22.Name = "Label22"
+        Me.Label22.Size = New System.Drawing.Size(66, 13)
+        Me.Label22.TabIndex = 188
+        Me.Label22.Text = "Investing Co"
+        Me.Label22.UseWaitCursor = True
+        '
+        'cboGroup
+        '
+        Me.cboGroup.AddFormDescription = Nothing
+        Me.cboGroup.AddFormName = Nothing
+        Me.cboGroup.AllowTextValidating = True
+        Me.cboGroup.assemblyName = Nothing
+        Me.cboGroup.BackColor = System.Drawing.Color.Transparent
+        Me.cboGroup.ConnectionString = Nothing
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboGroup.DecimalPoint = 0
+        Me.cboGroup.IncludeField = Nothing
+        Me.cboGroup.IncludeID = False
+        Me.cboGroup.Location = New System.Drawing.Point(82, 151)
+        Me.cboGroup.LookupDataBinding = Nothing
+        Me.cboGroup.MaxLength = Nothing
+        Me.cboGroup.Name = "cboGroup"
+        Me.cboGroup.OrderBy = Nothing
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboGroup.ReturnValue = Nothing
+        Me.cboGroup.RowsPerPage = 0
+        Me.cboGroup.SetQuerry = Nothing
+        Me.cboGroup.Size = New System.Drawing.Size(192, 21)
+        Me.cboGroup.StarRankingField = Nothing
+        Me.cboGroup.TabIndex = 186
+        Me.cboGroup.WhereClause = Nothing
+        '
+        'lblEntity
+        '
+        Me.lblEntity.AutoSize = True
+        Me.lblEntity.Location = New System.Drawing.Point(10, 132)
+        Me.lblEntity.Name = "lblEntity"
+        Me.lblEntity.Size = New System.Drawing.Size(33, 13)
+        Me.lblEntity.TabIndex = 187
+        Me.lblEntity.Text = "Entity"
+        '
+        'pnlHeaderInfo
+        '
+        Me.pnlHeaderInfo.BackColor = System.Drawing.Color.Transparent
+        Me.pnlHeaderInfo.Controls.Add(Me.ChkAll)
+        Me.pnlHeaderInfo.Controls.Add(Me.Label4)
+        Me.pnlHeaderInfo.Controls.Add(Me.txtAggregate)
+        Me.pnlHeaderInfo.Controls.Add(Me.chkrestrict)
+        Me.pnlHeaderInfo.Controls.Add(Me.Label3)
+        Me.pnlHeaderInfo.Controls.Add(Me.cboBatch)
+        Me.pnlHeaderInfo.Controls.Add(Me.chkShowAll)
+        Me.pnlHeaderInfo.Controls.Add(Me.Label5)
+        Me.pnlHeaderInfo.Controls.Add(Me.lblPeriod)
+        Me.pnlHeaderInfo.Controls.Add(Me.cboPeriod)
+        Me.pnlHeaderInfo.Controls.Add(Me.ShapeContainer1)
+        Me.pnlHeaderInfo.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pnlHeaderInfo.Location = New System.Drawing.Point(0, 25)
+        Me.pnlHeaderInfo.Name = "pnlHeaderInfo"
+        Me.pnlHeaderInfo.Size = New System.Drawing.Size(970, 93)
+        Me.pnlHeaderInfo.TabIndex = 0
+        '
+        'ChkAll
+        '
+        Me.ChkAll.AutoSize = True
+        Me.ChkAll.BackColor = System.Drawing.Color.Transparent
+        Me.ChkAll.Location = New System.Drawing.Point(888, 48)
+        Me.ChkAll.Name = "ChkAll"
+        Me.ChkAll.Size = New System.Drawing.Size(67, 17)
+        Me.ChkAll.TabIndex = 7
+        Me.ChkAll.Text = "Show All"
+        Me.ChkAll.UseVisualStyleBackColor = False
+        '
+        'Label4
+        '
+        Me.Label4.AutoSize = True
+        Me.Label4.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label4.Location = New System.Drawing.Point(521, 18)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(105, 15)
+        Me.Label4.TabIndex = 5
+        Me.Label4.Text = "Aggregate Code 2"
+        '
+        'txtAggregate
+        '
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtAggregate.Location = New System.Drawing.Point(632, 16)
+        Me.txtAggregate.Name = "txtAggregate"
+        Me.txtAggregate.Size = New System.Drawing.Size(280, 20)
+        Me.txtAggregate.TabIndex = 6
+        Me.txtAggregate.Tag = "AggregateCode"
+        '
+        'chkrestrict
+        '
+        Me.chkrestrict.AutoSize = True
+        Me.chkrestrict.BackColor = System.Drawing.Color.Transparent
+        Me.chkrestrict.Location = New System.Drawing.Point(711, 72)
+        Me.chkrestrict.Name = "chkrestrict"
+        Me.chkrestrict.Size = New System.Drawing.Size(166, 17)
+        Me.chkrestrict.TabIndex = 9
+        Me.chkrestrict.Text = "Restrict NCI’s Share of losses"
+        Me.chkrestrict.UseVisualStyleBackColor = False
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label3.Location = New System.Drawing.Point(14, 17)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(103, 15)
+        Me.Label3.TabIndex = 1
+        Me.Label3.Text = "Batch Description"
+        '
+        'cboBatch
+        '
+        Me.cboBatch.AddFormDescription = ""
+        Me.cboBatch.AddFormName = ""
+        Me.cboBatch.AllowTextValidating = False
+        Me.cboBatch.assemblyName = ""
+        Me.cboBatch.BackColor = System.Drawing.Color.Transparent
+        Me.cboBatch.ConnectionString = Nothing
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboBatch.DecimalPoint = 0
+        Me.cboBatch.IncludeField = Nothing
+        Me.cboBatch.IncludeID = False
+        Me.cboBatch.Location = New System.Drawing.Point(142, 16)
+        Me.cboBatch.LookupDataBinding = Nothing
+        Me.cboBatch.MaxLength = Nothing
+        Me.cboBatch.Name = "cboBatch"
+        Me.cboBatch.OrderBy = Nothing
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboBatch.ReturnValue = Nothing
+        Me.cboBatch.RowsPerPage = 0
+        Me.cboBatch.SetQuerry = Nothing
+        Me.cboBatch.Size = New System.Drawing.Size(324, 21)
+        Me.cboBatch.StarRankingField = Nothing
+        Me.cboBatch.TabIndex = 2
+        Me.cboBatch.WhereClause = Nothing
+        '
+        'chkShowAll
+        '
+        Me.chkShowAll.AutoSize = True
+        Me.chkShowAll.BackColor = System.Drawing.Color.Transparent
+        Me.chkShowAll.Location = New System.Drawing.Point(888, 72)
+        Me.chkShowAll.Name = "chkShowAll"
+        Me.chkShowAll.Size = New System.Drawing.Size(73, 17)
+        Me.chkShowAll.TabIndex = 10
+        Me.chkShowAll.Text = "Select All "
+        Me.chkShowAll.UseVisualStyleBackColor = False
+        '
+        'Label5
+        '
+        Me.Label5.AutoSize = True
+        Me.Label5.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label5.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.Label5.Location = New System.Drawing.Point(10, 71)
+        Me.Label5.Name = "Label5"
+        Me.Label5.Size = New System.Drawing.Size(52, 15)
+        Me.Label5.TabIndex = 8
+        Me.Label5.Text = "Details"
+        '
+        'lblPeriod
+        '
+        Me.lblPeriod.AutoSize = True
+        Me.lblPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPeriod.Location = New System.Drawing.Point(15, 43)
+        Me.lblPeriod.Name = "lblPeriod"
+        Me.lblPeriod.Size = New System.Drawing.Size(43, 15)
+        Me.lblPeriod.TabIndex = 3
+        Me.lblPeriod.Text = "Period"
+        '
+        'cboPeriod
+        '
+        Me.cboPeriod.AddFormDescription = "Financial Period"
+        Me.cboPeriod.AddFormName = "M_FinancialSetup"
+        Me.cboPeriod.AllowTextValidating = True
+        Me.cboPeriod.assemblyName = "ObreRix"
+        Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.cboPeriod.ConnectionString = Nothing
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboPeriod.DecimalPoint = 0
+        Me.cboPeriod.IncludeField = Nothing
+        Me.cboPeriod.IncludeID = False
+        Me.cboPeriod.Location = New System.Drawing.Point(142, 44)
+        Me.cboPeriod.LookupDataBinding = Nothing
+        Me.cboPeriod.MaxLength = Nothing
+        Me.cboPeriod.Name = "cboPeriod"
+        Me.cboPeriod.OrderBy = Nothing
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Full
+        Me.cboPeriod.ReturnValue = Nothing
+        Me.cboPeriod.RowsPerPage = 0
+        Me.cboPeriod.SetQuerry = Nothing
+        Me.cboPeriod.Size = New System.Drawing.Size(324, 21)
+        Me.cboPeriod.StarRankingField = Nothing
+        Me.cboPeriod.TabIndex = 4
+        Me.cboPeriod.WhereClause = Nothing
+        '
+        'ShapeContainer1
+        '
+        Me.ShapeContainer1.Location = New System.Drawing.Point(0, 0)
+        Me.ShapeContainer1.Margin = New System.Windows.Forms.Padding(0)
+        Me.ShapeContainer1.Name = "ShapeContainer1"
+        Me.ShapeContainer1.Shapes.AddRange(New Microsoft.VisualBasic.PowerPacks.Shape() {Me.LineShape1})
+        Me.ShapeContainer1.Size = New System.Drawing.Size(970, 93)
+        Me.ShapeContainer1.TabIndex = 210
+        Me.ShapeContainer1.TabStop = False
+        '
+        'LineShape1
+        '
+        Me.LineShape1.BorderColor = System.Drawing.Color.Silver
+        Me.LineShape1.Name = "LineShape1"
+        Me.LineShape1.X1 = 61
+        Me.LineShape1.X2 = 703
+        Me.LineShape1.Y1 = 80
+        Me.LineShape1.Y2 = 80
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.BackColor = System.Drawing.Color.Transparent
+        Me.tlbBsForm.Dock = System.Windows.Forms.DockStyle.Top
+        Me.tlbBsForm.EnabledCloseButton = True
+        Me.tlbBsForm.EnabledCopyButton = True
+        Me.tlbBsForm.EnabledDeleteButton = True
+        Me.tlbBsForm.EnabledDownButton = True
+        Me.tlbBsForm.EnabledExportButton = True
+        Me.tlbBsForm.EnabledGenerateButton = True
+        Me.tlbBsForm.EnabledImportButton = True
+        Me.tlbBsForm.EnabledPrintButton = True
+        Me.tlbBsForm.EnabledProcessButton = True
+        Me.tlbBsForm.EnabledRecurringButton = True
+        Me.tlbBsForm.EnabledSaveNCloseButton = True
+        Me.tlbBsForm.EnabledSaveNNewButton = True
+        Me.tlbBsForm.EnabledUpButton = True
+        Me.tlbBsForm.Location = New System.Drawing.Point(0, 0)
+        Me.tlbBsForm.Name = "tlbBsForm"
+        Me.tlbBsForm.ShowCloseButton = True
+        Me.tlbBsForm.ShowCopyButton = True
+        Me.tlbBsForm.ShowDeleteButton = True
+        Me.tlbBsForm.ShowDownButton = False
+        Me.tlbBsForm.ShowExportButton = False
+        Me.tlbBsForm.ShowGenerateButton = False
+        Me.tlbBsForm.ShowImportButton = False
+        Me.tlbBsForm.ShowPrintButton = False
+        Me.tlbBsForm.ShowProcessButton = True
+        Me.tlbBsForm.ShowRecurringMenu = False
+        Me.tlbBsForm.ShowSaveNCloseButton = True
+        Me.tlbBsForm.ShowSaveNNewButton = True
+        Me.tlbBsForm.ShowUpButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(970, 25)
+        Me.tlbBsForm.TabIndex = 12
+        '
+        'W_BatchMinorityInterestShareofProfit
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(984, 581)
+        Me.Controls.Add(Me.bpnlBsForm)
+        Me.Name = "W_BatchMinorityInterestShareofProfit"
+        Me.Text = "W_BatchMinorityInterestShareofProfit"
+        Me.bpnlBsForm.ResumeLayout(False)
+        Me.tabInfomation.ResumeLayout(False)
+        Me.tabpSummary.ResumeLayout(False)
+        Me.tabpDetails.ResumeLayout(False)
+        Me.bpnlTabPage.ResumeLayout(False)
+        Me.bpnlTabPage.PerformLayout()
+        CType(Me.dgvDetails, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.dgResult, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.pnlHeaderInfo.ResumeLayout(False)
+        Me.pnlHeaderInfo.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+
+    Public WithEvents bpnlBsForm As VbPowerPack.BlendPanel
+    Public WithEvents tabInfomation As System.Windows.Forms.TabControl
+    Public WithEvents tabpSummary As System.Windows.Forms.TabPage
+    Public WithEvents dgvSummary As DrateTix.FMerge_DataGridView_Ext
+    Public WithEvents tabpDetails As System.Windows.Forms.TabPage
+    Public WithEvents bpnlTabPage As VbPowerPack.BlendPanel
+    Friend WithEvents pnlHeaderInfo As System.Windows.Forms.Panel
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents cboBatch As DrateTix.FMerge_LookUp
+    Friend WithEvents chkShowAll As System.Windows.Forms.CheckBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents lblPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents ShapeContainer1 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
+    Friend WithEvents LineShape1 As Microsoft.VisualBasic.PowerPacks.LineShape
+    Public WithEvents tlbBsForm As DrateTix.FMerge_Toolbar
+    Friend WithEvents chkrestrict As System.Windows.Forms.CheckBox
+    Friend WithEvents chkIsGroup As System.Windows.Forms.CheckBox
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents lblPercentageShareholding As System.Windows.Forms.Label
+    Friend WithEvents cboPercentageShareholding As DrateTix.FMerge_LookUp
+    Friend WithEvents cboMI_BS As DrateTix.FMerge_LookUp
+    Friend WithEvents Label63 As System.Windows.Forms.Label
+    Friend WithEvents cboMI_PL As DrateTix.FMerge_LookUp
+    Friend WithEvents Label61 As System.Windows.Forms.Label
+    Friend WithEvents dgResult As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents txtTotalCredit As DrateTix.FMerge_TextBox
+    Friend WithEvents txtTotalDebit As DrateTix.FMerge_TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents lblMIBalance As System.Windows.Forms.Label
+    Friend WithEvents txtMIBalance As DrateTix.FMerge_TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents txtAggregate As DrateTix.FMerge_TextBox
+    Friend WithEvents ChkAll As System.Windows.Forms.CheckBox
+    Friend WithEvents dgvDetails As DrateTix.FMerge_DataGridViewEntry
+End Class

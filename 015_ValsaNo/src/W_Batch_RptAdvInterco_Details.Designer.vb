@@ -1,0 +1,429 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class W_Batch_RptAdvInterco_Details
+    Inherits ValsaNo.bsForm
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Me.pnlHeaderInfo = New System.Windows.Forms.Panel()
+        Me.numTracehold = New DrateTix.FMerge_NumberBox()
+        Me.lblTracehold = New System.Windows.Forms.Label()
+        Me.cboType = New DrateTix.FMerge_LookUp()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.btnBrowse = New System.Windows.Forms.Button()
+        Me.txtImportLocation = New DrateTix.FMerge_TextBox()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.ChkAll = New System.Windows.Forms.CheckBox()
+        Me.chkShowAll = New System.Windows.Forms.CheckBox()
+        Me.lblDetailLine = New System.Windows.Forms.Label()
+        Me.lblBatchDesc = New System.Windows.Forms.Label()
+        Me.cboBatch = New DrateTix.FMerge_LookUp()
+        Me.lblDetails = New System.Windows.Forms.Label()
+        Me.lblPeriod = New System.Windows.Forms.Label()
+        Me.cboPeriod = New DrateTix.FMerge_LookUp()
+        Me.dgvDetails = New DrateTix.FMerge_DataGridViewEntry(Me.components)
+        Me.cboEntity = New DrateTix.FMerge_LookUp()
+        Me.lblEntity = New System.Windows.Forms.Label()
+        Me.tabInfomation.SuspendLayout()
+        Me.tabpSummary.SuspendLayout()
+        Me.tabpDetails.SuspendLayout()
+        Me.bpnlTabPage.SuspendLayout()
+        Me.bpnlBsForm.SuspendLayout()
+        Me.pnlHeaderInfo.SuspendLayout()
+        CType(Me.dgvDetails, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'tabInfomation
+        '
+        Me.tabInfomation.Size = New System.Drawing.Size(984, 582)
+        '
+        'tabpSummary
+        '
+        Me.tabpSummary.Size = New System.Drawing.Size(971, 556)
+        '
+        'tabpDetails
+        '
+        Me.tabpDetails.Size = New System.Drawing.Size(976, 556)
+        '
+        'bpnlTabPage
+        '
+        Me.bpnlTabPage.Controls.Add(Me.dgvDetails)
+        Me.bpnlTabPage.Controls.Add(Me.cboEntity)
+        Me.bpnlTabPage.Controls.Add(Me.lblEntity)
+        Me.bpnlTabPage.Controls.Add(Me.pnlHeaderInfo)
+        Me.bpnlTabPage.Size = New System.Drawing.Size(970, 550)
+        Me.bpnlTabPage.TabIndex = 17
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.pnlHeaderInfo, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblEntity, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboEntity, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.dgvDetails, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.ShowCopyButton = True
+        Me.tlbBsForm.ShowDownButton = False
+        Me.tlbBsForm.ShowProcessButton = True
+        Me.tlbBsForm.ShowUpButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(970, 25)
+        Me.tlbBsForm.TabIndex = 17
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Size = New System.Drawing.Size(984, 582)
+        '
+        'dgvSummary
+        '
+        Me.dgvSummary.Size = New System.Drawing.Size(965, 550)
+        '
+        'pnlHeaderInfo
+        '
+        Me.pnlHeaderInfo.BackColor = System.Drawing.Color.Transparent
+        Me.pnlHeaderInfo.Controls.Add(Me.numTracehold)
+        Me.pnlHeaderInfo.Controls.Add(Me.lblTracehold)
+        Me.pnlHeaderInfo.Controls.Add(Me.cboType)
+        Me.pnlHeaderInfo.Controls.Add(Me.Label1)
+        Me.pnlHeaderInfo.Controls.Add(Me.btnBrowse)
+        Me.pnlHeaderInfo.Controls.Add(Me.txtImportLocation)
+        Me.pnlHeaderInfo.Controls.Add(Me.Label4)
+        Me.pnlHeaderInfo.Controls.Add(Me.ChkAll)
+        Me.pnlHeaderInfo.Controls.Add(Me.chkShowAll)
+        Me.pnlHeaderInfo.Controls.Add(Me.lblDetailLine)
+        Me.pnlHeaderInfo.Controls.Add(Me.lblBatchDesc)
+        Me.pnlHeaderInfo.Controls.Add(Me.cboBatch)
+        Me.pnlHeaderInfo.Controls.Add(Me.lblDetails)
+        Me.pnlHeaderInfo.Controls.Add(Me.lblPeriod)
+        Me.pnlHeaderInfo.Controls.Add(Me.cboPeriod)
+        Me.pnlHeaderInfo.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pnlHeaderInfo.Location = New System.Drawing.Point(0, 25)
+        Me.pnlHeaderInfo.Name = "pnlHeaderInfo"
+        Me.pnlHeaderInfo.Size = New System.Drawing.Size(970, 163)
+        Me.pnlHeaderInfo.TabIndex = 16
+        '
+        'numTracehold
+        '
+        Me.numTracehold.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numTracehold.DataType = DrateTix.FMerge_NumberBox.intDataType.Int
+        Me.numTracehold.DecimalPoint = 0
+        Me.numTracehold.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.numTracehold.Location = New System.Drawing.Point(142, 85)
+        Me.numTracehold.Name = "numTracehold"
+        Me.numTracehold.Size = New System.Drawing.Size(224, 21)
+        Me.numTracehold.TabIndex = 9
+        Me.numTracehold.Text = "0"
+        Me.numTracehold.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        '
+        'lblTracehold
+        '
+        Me.lblTracehold.AutoSize = True
+        Me.lblTracehold.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblTracehold.Location = New System.Drawing.Point(20, 88)
+        Me.lblTracehold.Name = "lblTracehold"
+        Me.lblTracehold.Size = New System.Drawing.Size(62, 15)
+        Me.lblTracehold.TabIndex = 8
+        Me.lblTracehold.Text = "Threshold"
+        '
+        'cboType
+        '
+        Me.cboType.AddFormDescription = Nothing
+        Me.cboType.AddFormName = Nothing
+        Me.cboType.AllowTextValidating = True
+        Me.cboType.assemblyName = Nothing
+        Me.cboType.BackColor = System.Drawing.Color.Transparent
+        Me.cboType.ConnectionString = Nothing
+        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboType.DecimalPoint = 0
+        Me.cboType.IncludeField = Nothing
+        Me.cboType.IncludeID = False
+        Me.cboType.Location = New System.Drawing.Point(142, 58)
+        Me.cboType.LookupDataBinding = Nothing
+        Me.cboType.MaxLength = Nothing
+        Me.cboType.Name = "cboType"
+        Me.cboType.OrderBy = Nothing
+        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.cboType.ReturnValue = Nothing
+        Me.cboType.RowsPerPage = 0
+        Me.cboType.SetQuerry = Nothing
+        Me.cboType.Size = New System.Drawing.Size(360, 21)
+        Me.cboType.StarRankingField = Nothing
+        Me.cboType.TabIndex = 7
+        Me.cboType.WhereClause = Nothing
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.BackColor = System.Drawing.Color.Transparent
+        Me.Label1.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label1.Location = New System.Drawing.Point(20, 61)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(71, 15)
+        Me.Label1.TabIndex = 6
+        Me.Label1.Text = "Transaction"
+        '
+        'btnBrowse
+        '
+        Me.btnBrowse.Location = New System.Drawing.Point(502, 30)
+        Me.btnBrowse.Name = "btnBrowse"
+        Me.btnBrowse.Size = New System.Drawing.Size(30, 23)
+        Me.btnBrowse.TabIndex = 5
+        Me.btnBrowse.Text = "..."
+        Me.btnBrowse.UseVisualStyleBackColor = True
+        '
+        'txtImportLocation
+        '
+        Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtImportLocation.Location = New System.Drawing.Point(142, 32)
+        Me.txtImportLocation.Name = "txtImportLocation"
+        Me.txtImportLocation.ReadOnly = True
+        Me.txtImportLocation.Size = New System.Drawing.Size(360, 20)
+        Me.txtImportLocation.TabIndex = 4
+        '
+        'Label4
+        '
+        Me.Label4.AutoSize = True
+        Me.Label4.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label4.Location = New System.Drawing.Point(20, 35)
+        Me.Label4.Name = "Label4"
+        Me.Label4.Size = New System.Drawing.Size(97, 15)
+        Me.Label4.TabIndex = 3
+        Me.Label4.Text = "Default Directory"
+        '
+        'ChkAll
+        '
+        Me.ChkAll.AutoSize = True
+        Me.ChkAll.BackColor = System.Drawing.Color.Transparent
+        Me.ChkAll.Location = New System.Drawing.Point(762, 116)
+        Me.ChkAll.Name = "ChkAll"
+        Me.ChkAll.Size = New System.Drawing.Size(67, 17)
+        Me.ChkAll.TabIndex = 12
+        Me.ChkAll.Text = "Show All"
+        Me.ChkAll.UseVisualStyleBackColor = False
+        '
+        'chkShowAll
+        '
+        Me.chkShowAll.AutoSize = True
+        Me.chkShowAll.BackColor = System.Drawing.Color.Transparent
+        Me.chkShowAll.Location = New System.Drawing.Point(856, 116)
+        Me.chkShowAll.Name = "chkShowAll"
+        Me.chkShowAll.Size = New System.Drawing.Size(73, 17)
+        Me.chkShowAll.TabIndex = 13
+        Me.chkShowAll.Text = "Select All "
+        Me.chkShowAll.UseVisualStyleBackColor = False
+        '
+        'lblDetailLine
+        '
+        Me.lblDetailLine.AutoSize = True
+        Me.lblDetailLine.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblDetailLine.ForeColor = System.Drawing.Color.Gray
+        Me.lblDetailLine.Location = New System.Drawing.Point(63, 137)
+        Me.lblDetailLine.Name = "lblDetailLine"
+        Me.lblDetailLine.Size = New System.Drawing.Size(889, 15)
+        Me.lblDetailLine.TabIndex = 15
+        Me.lblDetailLine.Text = "______________________________________________________________________________________________________________________________"
+        '
+        'lblBatchDesc
+        '
+        Me.lblBatchDesc.AutoSize = True
+        Me.lblBatchDesc.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblBatchDesc.Location = New System.Drawing.Point(20, 8)
+        Me.lblBatchDesc.Name = "lblBatchDesc"
+        Me.lblBatchDesc.Size = New System.Drawing.Size(103, 15)
+        Me.lblBatchDesc.TabIndex = 1
+        Me.lblBatchDesc.Text = "Batch Description"
+        '
+        'cboBatch
+        '
+        Me.cboBatch.AddFormDescription = ""
+        Me.cboBatch.AddFormName = ""
+        Me.cboBatch.AllowTextValidating = False
+        Me.cboBatch.assemblyName = ""
+        Me.cboBatch.BackColor = System.Drawing.Color.Transparent
+        Me.cboBatch.ConnectionString = Nothing
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboBatch.DecimalPoint = 0
+        Me.cboBatch.IncludeField = Nothing
+        Me.cboBatch.IncludeID = False
+        Me.cboBatch.Location = New System.Drawing.Point(142, 5)
+        Me.cboBatch.LookupDataBinding = Nothing
+        Me.cboBatch.MaxLength = Nothing
+        Me.cboBatch.Name = "cboBatch"
+        Me.cboBatch.OrderBy = Nothing
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.cboBatch.ReturnValue = Nothing
+        Me.cboBatch.RowsPerPage = 0
+        Me.cboBatch.SetQuerry = Nothing
+        Me.cboBatch.Size = New System.Drawing.Size(300, 21)
+        Me.cboBatch.StarRankingField = Nothing
+        Me.cboBatch.TabIndex = 2
+        Me.cboBatch.WhereClause = Nothing
+        '
+        'lblDetails
+        '
+        Me.lblDetails.AutoSize = True
+        Me.lblDetails.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblDetails.ForeColor = System.Drawing.Color.MidnightBlue
+        Me.lblDetails.Location = New System.Drawing.Point(5, 137)
+        Me.lblDetails.Name = "lblDetails"
+        Me.lblDetails.Size = New System.Drawing.Size(52, 15)
+        Me.lblDetails.TabIndex = 14
+        Me.lblDetails.Text = "Details"
+        '
+        'lblPeriod
+        '
+        Me.lblPeriod.AutoSize = True
+        Me.lblPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPeriod.Location = New System.Drawing.Point(569, 8)
+        Me.lblPeriod.Name = "lblPeriod"
+        Me.lblPeriod.Size = New System.Drawing.Size(43, 15)
+        Me.lblPeriod.TabIndex = 10
+        Me.lblPeriod.Text = "Period"
+        '
+        'cboPeriod
+        '
+        Me.cboPeriod.AddFormDescription = "Financial Period"
+        Me.cboPeriod.AddFormName = "M_FinancialSetup"
+        Me.cboPeriod.AllowTextValidating = True
+        Me.cboPeriod.assemblyName = "ObreRix"
+        Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.cboPeriod.ConnectionString = Nothing
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboPeriod.DecimalPoint = 0
+        Me.cboPeriod.IncludeField = Nothing
+        Me.cboPeriod.IncludeID = False
+        Me.cboPeriod.Location = New System.Drawing.Point(618, 5)
+        Me.cboPeriod.LookupDataBinding = Nothing
+        Me.cboPeriod.MaxLength = Nothing
+        Me.cboPeriod.Name = "cboPeriod"
+        Me.cboPeriod.OrderBy = Nothing
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Decimal]
+        Me.cboPeriod.ReturnValue = Nothing
+        Me.cboPeriod.RowsPerPage = 0
+        Me.cboPeriod.SetQuerry = Nothing
+        Me.cboPeriod.Size = New System.Drawing.Size(211, 21)
+        Me.cboPeriod.StarRankingField = Nothing
+        Me.cboPeriod.TabIndex = 11
+        Me.cboPeriod.WhereClause = Nothing
+        '
+        'dgvDetails
+        '
+        Me.dgvDetails.AllowUserToAddRows = False
+        Me.dgvDetails.AllowUserToDeleteRows = False
+        Me.dgvDetails.AllowUserToResizeColumns = False
+        Me.dgvDetails.AllowUserToResizeRows = False
+        Me.dgvDetails.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.dgvDetails.BackgroundColor = System.Drawing.Color.White
+        Me.dgvDetails.CellBorderStyle = System.Windows.Forms.DataGridViewCellBorderStyle.Raised
+        Me.dgvDetails.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.dgvDetails.DataGridContextMenu = False
+        Me.dgvDetails.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnEnter
+        Me.dgvDetails.Location = New System.Drawing.Point(2, 194)
+        Me.dgvDetails.MultiSelect = False
+        Me.dgvDetails.Name = "dgvDetails"
+        DataGridViewCellStyle1.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle1.BackColor = System.Drawing.Color.LightSteelBlue
+        DataGridViewCellStyle1.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle1.ForeColor = System.Drawing.SystemColors.WindowText
+        DataGridViewCellStyle1.SelectionBackColor = System.Drawing.Color.LightSteelBlue
+        DataGridViewCellStyle1.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgvDetails.RowHeadersDefaultCellStyle = DataGridViewCellStyle1
+        Me.dgvDetails.RowHeadersWidthSizeMode = System.Windows.Forms.DataGridViewRowHeadersWidthSizeMode.DisableResizing
+        Me.dgvDetails.Size = New System.Drawing.Size(961, 351)
+        Me.dgvDetails.TabIndex = 1
+        Me.dgvDetails.Visible = False
+        '
+        'cboEntity
+        '
+        Me.cboEntity.AddFormDescription = ""
+        Me.cboEntity.AddFormName = ""
+        Me.cboEntity.AllowTextValidating = True
+        Me.cboEntity.assemblyName = ""
+        Me.cboEntity.BackColor = System.Drawing.Color.Transparent
+        Me.cboEntity.ConnectionString = Nothing
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DecimalPoint = 0
+        Me.cboEntity.IncludeField = Nothing
+        Me.cboEntity.IncludeID = False
+        Me.cboEntity.Location = New System.Drawing.Point(53, 220)
+        Me.cboEntity.LookupDataBinding = Nothing
+        Me.cboEntity.MaxLength = Nothing
+        Me.cboEntity.Name = "cboEntity"
+        Me.cboEntity.OrderBy = Nothing
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.cboEntity.ReturnValue = Nothing
+        Me.cboEntity.RowsPerPage = 0
+        Me.cboEntity.SetQuerry = Nothing
+        Me.cboEntity.Size = New System.Drawing.Size(222, 21)
+        Me.cboEntity.StarRankingField = Nothing
+        Me.cboEntity.TabIndex = 2
+        Me.cboEntity.TabStop = False
+        Me.cboEntity.WhereClause = Nothing
+        '
+        'lblEntity
+        '
+        Me.lblEntity.AutoSize = True
+        Me.lblEntity.Location = New System.Drawing.Point(11, 225)
+        Me.lblEntity.Name = "lblEntity"
+        Me.lblEntity.Size = New System.Drawing.Size(33, 13)
+        Me.lblEntity.TabIndex = 1
+        Me.lblEntity.Text = "Entity"
+        '
+        'W_Batch_RptAdvInterco_Details
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(984, 582)
+        Me.Name = "W_Batch_RptAdvInterco_Details"
+        Me.Text = "Adv Interco Report - Income/Exp Batch"
+        Me.tabInfomation.ResumeLayout(False)
+        Me.tabpSummary.ResumeLayout(False)
+        Me.tabpDetails.ResumeLayout(False)
+        Me.bpnlTabPage.ResumeLayout(False)
+        Me.bpnlTabPage.PerformLayout()
+        Me.bpnlBsForm.ResumeLayout(False)
+        Me.pnlHeaderInfo.ResumeLayout(False)
+        Me.pnlHeaderInfo.PerformLayout()
+        CType(Me.dgvDetails, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents pnlHeaderInfo As System.Windows.Forms.Panel
+    Friend WithEvents ChkAll As System.Windows.Forms.CheckBox
+    Friend WithEvents lblBatchDesc As System.Windows.Forms.Label
+    Friend WithEvents cboBatch As DrateTix.FMerge_LookUp
+    Friend WithEvents chkShowAll As System.Windows.Forms.CheckBox
+    Friend WithEvents lblDetails As System.Windows.Forms.Label
+    Friend WithEvents lblPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents dgvDetails As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblDetailLine As System.Windows.Forms.Label
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents btnBrowse As System.Windows.Forms.Button
+    Friend WithEvents txtImportLocation As DrateTix.FMerge_TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents cboType As DrateTix.FMerge_LookUp
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents numTracehold As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblTracehold As System.Windows.Forms.Label
+End Class

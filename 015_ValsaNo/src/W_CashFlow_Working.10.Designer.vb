@@ -1,0 +1,52 @@
+Partial Class W_CashFlow_Working
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents WizardStep0 As DrateTix.UI.Wizard.Wizard
+    Friend WithEvents WizardIntro As DrateTix.UI.Wizard.WizardPage
+    Friend WithEvents ErrorProvider As System.Windows.Forms.ErrorProvider
+    Friend WithEvents Header1 As DrateTix.UI.Wizard.Header
+    Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents pnlSide As System.Windows.Forms.Panel
+    Friend WithEvents pnlMain As System.Windows.Forms.Panel
+    Friend WithEvents BlendPanel1 As VbPowerPack.BlendPanel
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents WizardSubsi As DrateTix.UI.Wizard.WizardPage
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents lblSubsiMain As System.Windows.Forms.Label
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents lblGroup As System.Windows.Forms.Label
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
+    Friend WithEvents lblGroupEntity As System.Windows.Forms.Label
+    Friend WithEvents lblGroupEntityLine As System.Windows.Forms.Label
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents WizardCFCatDetails As DrateTix.UI.Wizard.WizardPage
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents WizardCFMv1 As DrateTix.UI.Wizard.WizardPage
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents dgCFMv1Top As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblCFMV1TopHeader As System.Windows.Forms.Label
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents WizardCFMv2 As DrateTix.UI.Wizard.WizardPage
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents dgCFMv2Top As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblCFMv2TopHeader As System.Windows.Forms.Label
+    Friend WithEvents Panel8 As System.Windows.Forms.Panel
+    Friend WithEvents WizardCFNonCash2 As DrateTix.UI.Wizard.WizardPage
+    Friend WithEvents Panel11 As System.Windows.Forms.Panel
+    Friend WithEvents lblCFNonCash2Header As System.Windows.Forms.Label
+    Friend WithEvents Panel13 As System.Windows.Forms.Panel
+    Friend WithEvents lblPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents WizardProgress As DrateTix.UI.Wizard.WizardPage
+    Friend WithEvents Panel14 As System.Windows.Forms.Panel
+    Friend WithEvents lblPostingHeader As System.Windows.Forms.Label
+End Class

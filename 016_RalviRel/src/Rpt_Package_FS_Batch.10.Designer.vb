@@ -1,0 +1,50 @@
+Partial Class Rpt_Package_FS_Batch
+    Inherits RalviRel.bsForm
+
+    Friend WithEvents lblLevel3 As System.Windows.Forms.Label
+    Friend WithEvents chkRemoveZero3 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowDetail3 As System.Windows.Forms.CheckBox
+    Friend WithEvents lblFromPeriod3 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriod3 As System.Windows.Forms.Label
+    Friend WithEvents rdMultipleQuarterly4 As System.Windows.Forms.RadioButton
+    Friend WithEvents chkCustomDetailTotalOnly4 As System.Windows.Forms.CheckBox
+    Public WithEvents cboDetails4 As DrateTix.FMerge_LookUp
+    Public WithEvents lblDetails4 As System.Windows.Forms.Label
+    Friend WithEvents lblFilterOptionLine4 As System.Windows.Forms.Label
+    Friend WithEvents lblReportTypeLine4 As System.Windows.Forms.Label
+    Friend WithEvents rdAnalysisComparisonYTD4 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdAnalysisComparison4 As System.Windows.Forms.RadioButton
+    Friend WithEvents chkCompare4 As System.Windows.Forms.CheckBox
+    Friend WithEvents rdAnalysisQuarterly4 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdAnalysisYearly4 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdYearToPeriod4 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdYearToDate4 As System.Windows.Forms.RadioButton
+    Friend WithEvents lblReportType4 As System.Windows.Forms.Label
+    Friend WithEvents cboLevel4 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblLevel4 As System.Windows.Forms.Label
+    Friend WithEvents chkRemoveZero4 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowDetail4 As System.Windows.Forms.CheckBox
+    Friend WithEvents cboFromPeriod4 As DrateTix.FMerge_LookUp
+    Public WithEvents lblFromPeriod4 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriod4 As System.Windows.Forms.Label
+    Friend WithEvents rdMultipleQuarterly5 As System.Windows.Forms.RadioButton
+    Friend WithEvents chkCustomDetailTotalOnly5 As System.Windows.Forms.CheckBox
+    Public WithEvents cboDetails5 As DrateTix.FMerge_LookUp
+    Public WithEvents lblDetails5 As System.Windows.Forms.Label
+    Friend WithEvents lblFilterOptionLine5 As System.Windows.Forms.Label
+    Friend WithEvents lblReportTypeLine5 As System.Windows.Forms.Label
+    Friend WithEvents rdAnalysisComparisonYTD5 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdAnalysisComparison5 As System.Windows.Forms.RadioButton
+    Friend WithEvents chkCompare5 As System.Windows.Forms.CheckBox
+    Friend WithEvents rdYearToQuarter5 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdAnalysisQuarterly5 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdAnalysisYearly5 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdYearToPeriod5 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdYearToDate5 As System.Windows.Forms.RadioButton
+    Friend WithEvents lblReportType5 As System.Windows.Forms.Label
+    Friend WithEvents cboLevel5 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblLevel5 As System.Windows.Forms.Label
+    Friend WithEvents chkRemoveZero5 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowDetail5 As System.Windows.Forms.CheckBox
+    Friend WithEvents cboFromPeriod5 As DrateTix.FMerge_LookUp
+End Class

@@ -1,0 +1,54 @@
+Partial Class Rpt_Package_FS_Batch
+    Inherits bsForm
+
+    Friend WithEvents rdMultipleQuarterly7 As System.Windows.Forms.RadioButton
+    Friend WithEvents lblFilterOptionLine7 As System.Windows.Forms.Label
+    Friend WithEvents lblReportTypeLine7 As System.Windows.Forms.Label
+    Friend WithEvents rdAnalysisComparisonYTD7 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdAnalysisComparison7 As System.Windows.Forms.RadioButton
+    Friend WithEvents chkCompare7 As System.Windows.Forms.CheckBox
+    Friend WithEvents rdYearToQuarter7 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdAnalysisQuarterly7 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdAnalysisYearly7 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdYearToPeriod7 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdYearToDate7 As System.Windows.Forms.RadioButton
+    Friend WithEvents lblReportType7 As System.Windows.Forms.Label
+    Friend WithEvents cboLevel7 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblLevel7 As System.Windows.Forms.Label
+    Friend WithEvents chkRemoveZero7 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowDetail7 As System.Windows.Forms.CheckBox
+    Friend WithEvents cboFromPeriod7 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblFromPeriod7 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriod7 As System.Windows.Forms.Label
+    Friend WithEvents pnlSegmentGrp11 As System.Windows.Forms.Panel
+    Friend WithEvents rdMainGroup11 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdSubGroup11 As System.Windows.Forms.RadioButton
+    Friend WithEvents GrpType11 As System.Windows.Forms.GroupBox
+    Friend WithEvents rdAssets11 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdIndustries11 As System.Windows.Forms.RadioButton
+    Friend WithEvents lblFilterGrp11 As System.Windows.Forms.Label
+    Friend WithEvents lblFilterType11 As System.Windows.Forms.Label
+    Friend WithEvents cboLevel11 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblLevel11 As System.Windows.Forms.Label
+    Friend WithEvents chkRemoveZero11 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowDetail11 As System.Windows.Forms.CheckBox
+    Friend WithEvents cboFromPeriod11 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblFromPeriod11 As System.Windows.Forms.Label
+    Friend WithEvents lblFilterOptionLine11 As System.Windows.Forms.Label
+    Friend WithEvents lblFilterOption11 As System.Windows.Forms.Label
+    Friend WithEvents pnlSegmentGrp12 As System.Windows.Forms.Panel
+    Friend WithEvents rdMainGroup12 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdSubGroup12 As System.Windows.Forms.RadioButton
+    Friend WithEvents GrpType12 As System.Windows.Forms.GroupBox
+    Friend WithEvents rdAssets12 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdLocation12 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdIndustries12 As System.Windows.Forms.RadioButton
+    Friend WithEvents lblFilterGrp12 As System.Windows.Forms.Label
+    Friend WithEvents lblFilterType12 As System.Windows.Forms.Label
+    Friend WithEvents cboLevel12 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblLevel12 As System.Windows.Forms.Label
+    Friend WithEvents chkRemoveZero12 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowDetail12 As System.Windows.Forms.CheckBox
+    Friend WithEvents cboFromPeriod12 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblFromPeriod12 As System.Windows.Forms.Label
+End Class

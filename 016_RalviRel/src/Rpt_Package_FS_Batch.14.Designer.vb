@@ -1,0 +1,49 @@
+Partial Class Rpt_Package_FS_Batch
+    Inherits bsForm
+
+    Friend WithEvents cboPeriod9 As DrateTix.FMerge_LookUp
+    Friend WithEvents cboLevel9 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblLevel9 As System.Windows.Forms.Label
+    Friend WithEvents cboCFReconDesc9 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblCFReconDesc9 As System.Windows.Forms.Label
+    Friend WithEvents lblFixedType15 As System.Windows.Forms.Label
+    Friend WithEvents cboPercentageShareholding15 As DrateTix.FMerge_LookUp
+    Friend WithEvents rbtnFixed15 As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnEffective15 As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnDirect15 As System.Windows.Forms.RadioButton
+    Friend WithEvents lblReportTypeLine15 As System.Windows.Forms.Label
+    Friend WithEvents lblReportType15 As System.Windows.Forms.Label
+    Friend WithEvents cboLevel15 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblLevel15 As System.Windows.Forms.Label
+    Friend WithEvents chkRemoveZero15 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowDetail15 As System.Windows.Forms.CheckBox
+    Friend WithEvents cboFromPeriod15 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblFromPeriod15 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriodLine15 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriod15 As System.Windows.Forms.Label
+    Friend WithEvents chkIsGroup16 As System.Windows.Forms.CheckBox
+    Friend WithEvents cboEntity16 As DrateTix.FMerge_LookUp
+    Friend WithEvents chkRemoveZero16 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowDetail16 As System.Windows.Forms.CheckBox
+    Friend WithEvents lblEntity16 As System.Windows.Forms.Label
+    Friend WithEvents cboFromPeriod16 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblFromPeriod16 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriodLine16 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriod16 As System.Windows.Forms.Label
+    Friend WithEvents lblFilterOptionLine13 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriod13 As System.Windows.Forms.Label
+    Friend WithEvents cboAggEntity13 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblAggEntity13 As System.Windows.Forms.Label
+    Friend WithEvents cboAggGroup13 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblAggGroup13 As System.Windows.Forms.Label
+    Friend WithEvents cboEntity13 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblEntity13 As System.Windows.Forms.Label
+    Friend WithEvents cboGroup13 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblGroup13 As System.Windows.Forms.Label
+    Friend WithEvents cboToPeriod13 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblToPeriod13 As System.Windows.Forms.Label
+    Friend WithEvents cboToYear13 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblToYear13 As System.Windows.Forms.Label
+    Friend WithEvents cboFromPeriod13 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblFromPeriod13 As System.Windows.Forms.Label
+End Class

@@ -1,0 +1,50 @@
+Partial Class Rpt_Package_FS_Batch
+    Inherits bsForm
+
+    Friend WithEvents cboDetails1 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblDetails1 As System.Windows.Forms.Label
+    Friend WithEvents rdAnalysisComparison1 As System.Windows.Forms.RadioButton
+    Friend WithEvents cboFromPeriod1 As DrateTix.FMerge_LookUp
+    Friend WithEvents chkCompare1 As System.Windows.Forms.CheckBox
+    Friend WithEvents rdAnalysisQuarterly1 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdAnalysisYearly1 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdYearToDate1 As System.Windows.Forms.RadioButton
+    Friend WithEvents lblReportType1 As System.Windows.Forms.Label
+    Friend WithEvents cboLevel1 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblLevel1 As System.Windows.Forms.Label
+    Friend WithEvents chkRemoveZero1 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowDetail1 As System.Windows.Forms.CheckBox
+    Friend WithEvents lblFromPeriod1 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriod1 As System.Windows.Forms.Label
+    Friend WithEvents chkCustomDetailTotalOnly2 As System.Windows.Forms.CheckBox
+    Friend WithEvents lblFilterOptionLine2 As System.Windows.Forms.Label
+    Friend WithEvents lblReportTypeLine2 As System.Windows.Forms.Label
+    Friend WithEvents cboDetails2 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblDetails2 As System.Windows.Forms.Label
+    Friend WithEvents rdAnalysisComparison2 As System.Windows.Forms.RadioButton
+    Friend WithEvents cboFromPeriod2 As DrateTix.FMerge_LookUp
+    Friend WithEvents chkCompare2 As System.Windows.Forms.CheckBox
+    Friend WithEvents rdAnalysisQuarterly2 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdAnalysisYearly2 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdYearToDate2 As System.Windows.Forms.RadioButton
+    Friend WithEvents lblReportType2 As System.Windows.Forms.Label
+    Friend WithEvents chkRemoveZero2 As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowDetail2 As System.Windows.Forms.CheckBox
+    Friend WithEvents lblFromPeriod2 As System.Windows.Forms.Label
+    Friend WithEvents lblSelectPeriod2 As System.Windows.Forms.Label
+    Friend WithEvents cboLevel2 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblLevel2 As System.Windows.Forms.Label
+    Friend WithEvents chkCustomDetailTotalOnly3 As System.Windows.Forms.CheckBox
+    Friend WithEvents lblFilterOptionLine3 As System.Windows.Forms.Label
+    Friend WithEvents lblReportTypeLine3 As System.Windows.Forms.Label
+    Friend WithEvents cboDetails3 As DrateTix.FMerge_LookUp
+    Friend WithEvents lblDetails3 As System.Windows.Forms.Label
+    Friend WithEvents rdAnalysisComparison3 As System.Windows.Forms.RadioButton
+    Friend WithEvents cboFromPeriod3 As DrateTix.FMerge_LookUp
+    Friend WithEvents chkCompare3 As System.Windows.Forms.CheckBox
+    Friend WithEvents rdAnalysisQuarterly3 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdAnalysisYearly3 As System.Windows.Forms.RadioButton
+    Friend WithEvents rdYearToDate3 As System.Windows.Forms.RadioButton
+    Friend WithEvents lblReportType3 As System.Windows.Forms.Label
+    Friend WithEvents cboLevel3 As DrateTix.FMerge_LookUp
+End Class

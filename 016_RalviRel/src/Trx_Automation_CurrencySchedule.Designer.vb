@@ -1,0 +1,282 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Trx_Automation_CurrencySchedule
+    Inherits RalviRel.bsForm
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog
+        Me.rbtnExport = New System.Windows.Forms.RadioButton
+        Me.rbtnImport = New System.Windows.Forms.RadioButton
+        Me.btnBrowse = New System.Windows.Forms.Button
+        Me.txtDefaultLoc = New DrateTix.DralaNor_TextBox
+        Me.lblLocation = New System.Windows.Forms.Label
+        Me.ProgressBar = New System.Windows.Forms.ProgressBar
+        Me.txtFileName = New DrateTix.DralaNor_TextBox
+        Me.chkDefaultName = New System.Windows.Forms.CheckBox
+        Me.lblFileName = New System.Windows.Forms.Label
+        Me.pnlCheckBox = New System.Windows.Forms.Panel
+        Me.lblPeriod = New System.Windows.Forms.Label
+        Me.cboPeriod = New DrateTix.DralaNor_LookUp
+        Me.btnSetDefaultDir = New System.Windows.Forms.Button
+        Me.tabInfomation.SuspendLayout()
+        Me.tabpSummary.SuspendLayout()
+        Me.tabpDetails.SuspendLayout()
+        Me.bpnlTabPage.SuspendLayout()
+        Me.bpnlBsForm.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'tabInfomation
+        '
+        Me.tabInfomation.Size = New System.Drawing.Size(654, 262)
+        '
+        'tabpSummary
+        '
+        Me.tabpSummary.Size = New System.Drawing.Size(646, 236)
+        '
+        'tabpDetails
+        '
+        Me.tabpDetails.Size = New System.Drawing.Size(646, 236)
+        '
+        'bpnlTabPage
+        '
+        Me.bpnlTabPage.Controls.Add(Me.btnSetDefaultDir)
+        Me.bpnlTabPage.Controls.Add(Me.lblPeriod)
+        Me.bpnlTabPage.Controls.Add(Me.cboPeriod)
+        Me.bpnlTabPage.Controls.Add(Me.pnlCheckBox)
+        Me.bpnlTabPage.Controls.Add(Me.txtFileName)
+        Me.bpnlTabPage.Controls.Add(Me.chkDefaultName)
+        Me.bpnlTabPage.Controls.Add(Me.lblFileName)
+        Me.bpnlTabPage.Controls.Add(Me.ProgressBar)
+        Me.bpnlTabPage.Controls.Add(Me.btnBrowse)
+        Me.bpnlTabPage.Controls.Add(Me.txtDefaultLoc)
+        Me.bpnlTabPage.Controls.Add(Me.lblLocation)
+        Me.bpnlTabPage.Controls.Add(Me.rbtnExport)
+        Me.bpnlTabPage.Controls.Add(Me.rbtnImport)
+        Me.bpnlTabPage.Size = New System.Drawing.Size(640, 230)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.rbtnImport, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.rbtnExport, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblLocation, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtDefaultLoc, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.btnBrowse, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.ProgressBar, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblFileName, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.chkDefaultName, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.txtFileName, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.tlbBsForm, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.pnlCheckBox, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.cboPeriod, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.lblPeriod, 0)
+        Me.bpnlTabPage.Controls.SetChildIndex(Me.btnSetDefaultDir, 0)
+        '
+        'tlbBsForm
+        '
+        Me.tlbBsForm.ShowDeleteButton = False
+        Me.tlbBsForm.ShowDownButton = False
+        Me.tlbBsForm.ShowProcessButton = True
+        Me.tlbBsForm.ShowSaveNCloseButton = False
+        Me.tlbBsForm.ShowSaveNNewButton = False
+        Me.tlbBsForm.ShowUpButton = False
+        Me.tlbBsForm.Size = New System.Drawing.Size(640, 25)
+        Me.tlbBsForm.TabIndex = 14
+        '
+        'bpnlBsForm
+        '
+        Me.bpnlBsForm.Size = New System.Drawing.Size(654, 262)
+        '
+        'dgvSummary
+        '
+        Me.dgvSummary.Size = New System.Drawing.Size(640, 230)
+        '
+        'OpenFileDialog
+        '
+        Me.OpenFileDialog.DefaultExt = "xls"
+        '
+        'rbtnExport
+        '
+        Me.rbtnExport.AutoSize = True
+        Me.rbtnExport.Location = New System.Drawing.Point(83, 33)
+        Me.rbtnExport.Name = "rbtnExport"
+        Me.rbtnExport.Size = New System.Drawing.Size(55, 17)
+        Me.rbtnExport.TabIndex = 2
+        Me.rbtnExport.Text = "Export"
+        Me.rbtnExport.UseVisualStyleBackColor = True
+        '
+        'rbtnImport
+        '
+        Me.rbtnImport.AutoSize = True
+        Me.rbtnImport.Location = New System.Drawing.Point(14, 33)
+        Me.rbtnImport.Name = "rbtnImport"
+        Me.rbtnImport.Size = New System.Drawing.Size(54, 17)
+        Me.rbtnImport.TabIndex = 1
+        Me.rbtnImport.Text = "Import"
+        Me.rbtnImport.UseVisualStyleBackColor = True
+        '
+        'btnBrowse
+        '
+        Me.btnBrowse.Location = New System.Drawing.Point(514, 84)
+        Me.btnBrowse.Name = "btnBrowse"
+        Me.btnBrowse.Size = New System.Drawing.Size(30, 23)
+        Me.btnBrowse.TabIndex = 7
+        Me.btnBrowse.Text = "..."
+        Me.btnBrowse.UseVisualStyleBackColor = True
+        '
+        'txtDefaultLoc
+        '
+        Me.txtDefaultLoc.BackColor = System.Drawing.Color.WhiteSmoke
+        Me.txtDefaultLoc.DataType = DrateTix.DralaNor_TextBox.intDataType.TextType
+        Me.txtDefaultLoc.Enabled = False
+        Me.txtDefaultLoc.Location = New System.Drawing.Point(122, 86)
+        Me.txtDefaultLoc.Name = "txtDefaultLoc"
+        Me.txtDefaultLoc.ReadOnly = True
+        Me.txtDefaultLoc.Size = New System.Drawing.Size(385, 20)
+        Me.txtDefaultLoc.TabIndex = 6
+        '
+        'lblLocation
+        '
+        Me.lblLocation.AutoSize = True
+        Me.lblLocation.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblLocation.Location = New System.Drawing.Point(11, 88)
+        Me.lblLocation.Name = "lblLocation"
+        Me.lblLocation.Size = New System.Drawing.Size(97, 15)
+        Me.lblLocation.TabIndex = 5
+        Me.lblLocation.Text = "Default Directory"
+        '
+        'ProgressBar
+        '
+        Me.ProgressBar.Location = New System.Drawing.Point(14, 200)
+        Me.ProgressBar.Name = "ProgressBar"
+        Me.ProgressBar.Size = New System.Drawing.Size(609, 23)
+        Me.ProgressBar.TabIndex = 13
+        '
+        'txtFileName
+        '
+        Me.txtFileName.DataType = DrateTix.DralaNor_TextBox.intDataType.TextType
+        Me.txtFileName.Location = New System.Drawing.Point(122, 114)
+        Me.txtFileName.Name = "txtFileName"
+        Me.txtFileName.Size = New System.Drawing.Size(326, 20)
+        Me.txtFileName.TabIndex = 10
+        '
+        'chkDefaultName
+        '
+        Me.chkDefaultName.AutoSize = True
+        Me.chkDefaultName.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.chkDefaultName.Location = New System.Drawing.Point(456, 114)
+        Me.chkDefaultName.Name = "chkDefaultName"
+        Me.chkDefaultName.Size = New System.Drawing.Size(65, 19)
+        Me.chkDefaultName.TabIndex = 11
+        Me.chkDefaultName.TabStop = False
+        Me.chkDefaultName.Text = "Default"
+        Me.chkDefaultName.UseVisualStyleBackColor = True
+        '
+        'lblFileName
+        '
+        Me.lblFileName.AutoSize = True
+        Me.lblFileName.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblFileName.Location = New System.Drawing.Point(11, 116)
+        Me.lblFileName.Name = "lblFileName"
+        Me.lblFileName.Size = New System.Drawing.Size(64, 15)
+        Me.lblFileName.TabIndex = 9
+        Me.lblFileName.Text = "File Name"
+        '
+        'pnlCheckBox
+        '
+        Me.pnlCheckBox.BackColor = System.Drawing.Color.Transparent
+        Me.pnlCheckBox.Location = New System.Drawing.Point(9, 112)
+        Me.pnlCheckBox.Name = "pnlCheckBox"
+        Me.pnlCheckBox.Size = New System.Drawing.Size(540, 80)
+        Me.pnlCheckBox.TabIndex = 12
+        '
+        'lblPeriod
+        '
+        Me.lblPeriod.AutoSize = True
+        Me.lblPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblPeriod.Location = New System.Drawing.Point(11, 61)
+        Me.lblPeriod.Name = "lblPeriod"
+        Me.lblPeriod.Size = New System.Drawing.Size(43, 15)
+        Me.lblPeriod.TabIndex = 3
+        Me.lblPeriod.Text = "Period"
+        '
+        'cboPeriod
+        '
+        Me.cboPeriod.AddFormDescription = "Financial Period"
+        Me.cboPeriod.AddFormName = "M_FinancialSetup"
+        Me.cboPeriod.AllowTextValidating = True
+        Me.cboPeriod.assemblyName = "ObreRix"
+        Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
+        Me.cboPeriod.ConnectionString = Nothing
+        Me.cboPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.TextType
+        Me.cboPeriod.DecimalPoint = 0
+        Me.cboPeriod.IncludeField = Nothing
+        Me.cboPeriod.IncludeID = False
+        Me.cboPeriod.Location = New System.Drawing.Point(122, 58)
+        Me.cboPeriod.LookupDataBinding = Nothing
+        Me.cboPeriod.MaxLength = Nothing
+        Me.cboPeriod.Name = "cboPeriod"
+        Me.cboPeriod.OrderBy = Nothing
+        Me.cboPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.ChooseValuefromList
+        Me.cboPeriod.ReturnValue = Nothing
+        Me.cboPeriod.RowsPerPage = 0
+        Me.cboPeriod.SetQuerry = Nothing
+        Me.cboPeriod.Size = New System.Drawing.Size(222, 21)
+        Me.cboPeriod.StarRankingField = Nothing
+        Me.cboPeriod.TabIndex = 4
+        Me.cboPeriod.WhereClause = Nothing
+        '
+        'btnSetDefaultDir
+        '
+        Me.btnSetDefaultDir.Location = New System.Drawing.Point(550, 83)
+        Me.btnSetDefaultDir.Name = "btnSetDefaultDir"
+        Me.btnSetDefaultDir.Size = New System.Drawing.Size(85, 23)
+        Me.btnSetDefaultDir.TabIndex = 8
+        Me.btnSetDefaultDir.Text = "Set As Default"
+        Me.btnSetDefaultDir.UseVisualStyleBackColor = True
+        '
+        'Trx_Automation_CurrencySchedule
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(654, 262)
+        Me.Name = "Trx_Automation_CurrencySchedule"
+        Me.Text = "Trx_Automation_CurrencySchedule"
+        Me.tabInfomation.ResumeLayout(False)
+        Me.tabpSummary.ResumeLayout(False)
+        Me.tabpDetails.ResumeLayout(False)
+        Me.bpnlTabPage.ResumeLayout(False)
+        Me.bpnlTabPage.PerformLayout()
+        Me.bpnlBsForm.ResumeLayout(False)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents rbtnExport As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnImport As System.Windows.Forms.RadioButton
+    Friend WithEvents btnBrowse As System.Windows.Forms.Button
+    Friend WithEvents txtDefaultLoc As DrateTix.DralaNor_TextBox
+    Friend WithEvents lblLocation As System.Windows.Forms.Label
+    Friend WithEvents ProgressBar As System.Windows.Forms.ProgressBar
+    Friend WithEvents txtFileName As DrateTix.DralaNor_TextBox
+    Friend WithEvents chkDefaultName As System.Windows.Forms.CheckBox
+    Friend WithEvents lblFileName As System.Windows.Forms.Label
+    Friend WithEvents pnlCheckBox As System.Windows.Forms.Panel
+    Friend WithEvents lblPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboPeriod As DrateTix.DralaNor_LookUp
+    Friend WithEvents btnSetDefaultDir As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,311 @@
+Imports System.ComponentModel
+Imports FMergeBusiness.clsJournalEntry
+Imports DrateTix
+Imports FMergeBusiness
+
+Partial Public Class W_ComputationMinorityInterest
+    Inherits System.Windows.Forms.Form
+
+#Region "Form Intialize"
+
+    ''' <summary>
+    ''' Column 10 holds the tick box for each investment row. Every change rebuilds all four totals
+    ''' from zero over the ticked rows, so they are never adjusted incrementally.
+    ''' </summary>
+    Private Sub dgInvestment_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgInvestment.CellValidated
+        Dim intCtr As Integer
+        Dim lcol As Integer = e.ColumnIndex
+
+
+        If lcol = 10 Then
+            numCost.Text = 0
+            numInvestmentCost.Text = 0
+            numSharePurchase.Text = 0
+            numShareMI.Text = 0
+
+            For intCtr = 0 To dgInvestment.RowCount - 1
+                ' Only ticked rows count. If no row is ticked, every total stays 0, including the
+                ' minority share count.
+                If dgInvestment.Rows(intCtr).Cells(10).Value Then
+                    numCost.Text = CDbl(numCost.Text) + CDbl(dgInvestment.Rows(intCtr).Cells("EntityAssociateCost").Value)
+                    numInvestmentCost.Text = CDbl(numInvestmentCost.Text) + CDbl(dgInvestment.Rows(intCtr).Cells("ForexInvestmentCost").Value)
+                    numSharePurchase.Text = CDbl(numSharePurchase.Text) + CDbl(dgInvestment.Rows(intCtr).Cells("NoOfSharePurchased").Value)
+                    ' Minority shares are the total shares issued minus the shares purchased so
+                    ' far. For example, 1,000,000 issued less 600,000 and 150,000 purchased leaves
+                    ' 250,000.
+                    numShareMI.Text = numShareholding.Text - numSharePurchase.Text
+                End If
+            Next
+            ' The totals are formatted once, after the loop has finished adding raw values.
+            numCost.Text = clsExtended.FormatNumber(numCost.Text, False)
+            numInvestmentCost.Text = clsExtended.FormatNumber(numInvestmentCost.Text, False)
+            numSharePurchase.Text = clsExtended.FormatNumber(numSharePurchase.Text, False)
+            numShareMI.Text = clsExtended.FormatNumber(numShareMI.Text, False)
+        End If
+
+    End Sub
+
+    Private Sub dgInvestment_DataBindingComplete(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles dgInvestment.DataBindingComplete
+        ' The cost column is hidden here, but its values are still summed into numCost.
+        dgInvestment.Columns("EntityAssociateCost").Visible = False
+    End Sub
+
+    Private Sub dgShareholding_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgShareholding.CellValidated
+        Dim intCtr As Integer
+        Dim lcol As Integer = e.ColumnIndex
+        ' Column 5 is the tick box. Shares issued are summed over the ticked rows only, and the
+        ' result is mirrored into numSharesIssue.
+        If lcol = 5 Then
+            numShareholding.Text = 0
+
+            For intCtr = 0 To dgShareholding.RowCount - 1
+                If dgShareholding.Rows(intCtr).Cells(5).Value Then
+                    numShareholding.Text = CDbl(numShareholding.Text) + CDbl(dgShareholding.Rows(intCtr).Cells("TotalShareIssued").Value)
+                    numShareholding.Text = clsExtended.FormatNumber(numShareholding.Text, False)
+                End If
+            Next
+            numSharesIssue.Text = numShareholding.Text
+        End If
+    End Sub
+
+    Private Sub dgAcquisitionII_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgAcquisitionII.CellBeginEdit
+        Try
+            ' With no selected cell there is no column to look up, so the edit is refused.
+            If dgAcquisitionII.SelectedCells.Count > 0 Then
+                pclsJournal.gf_DatagridLookupColumn(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, cboEntity, cboGroup)
+            Else
+                e.Cancel = True
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    Private Sub dgAcquisitionII_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgAcquisitionII.CellEndEdit
+        If dgAcquisitionII.SelectedCells.Count > 0 Then
+            dgAcquisitionII.SelectedCells(0).ErrorText = ""
+
+            If e.RowIndex > -1 Then
+                ' Columns 2 and 3 are rewritten as whole numbers. "N0" rounds, so 1234.6 becomes
+                ' "1,235".
+                If e.ColumnIndex = 2 Or e.ColumnIndex = 3 Then
+                    Dim lPT_Amt As Double
+                    lPT_Amt = clsExtended.IsDBNumberNull(dgAcquisitionII.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
+                    dgAcquisitionII.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = lPT_Amt.ToString("N0")
+                End If
+            End If
+
+            pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
+
+            ' The row of the selected cell gets the current acquisition rate in column 4 before
+            ' the grid is recalculated.
+            dgAcquisitionII.Item(4, dgAcquisitionII.SelectedCells(0).RowIndex).Value = clsExtended.IsDBNumberNull(numAcqRate.Text)
+
+            pclsWPiecemealAcquisitionGoodwill.gf_CalculateDataGrid(dgAcquisitionII)
+        End If
+    End Sub
+
+    Private Sub dgAcquisitionII_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgAcquisitionII.CellLeave
+        ' Leaving a cell runs the same refresh as ending an edit, even if nothing was typed.
+        dgAcquisitionII_CellEndEdit(sender, e)
+    End Sub
+
+    Private Sub dgAcquisitionI_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgAcquisitionI.CellValidated
+        Try
+            Select Case e.ColumnIndex
+                Case 5
+                    ' A ticked row in column 5 rebuilds the second grid from that row's
+                    ' transaction date and acquisition type. Nothing is rebuilt if that grid has
+                    ' no rows.
+                    If dgAcquisitionI.Rows(e.RowIndex).Cells(e.ColumnIndex).Value Then
+                        If dgAcquisitionII.Rows.Count > 0 Then
+                            Dim dtpicker As New DateTimePicker
+                            Dim lacquisitionType As String = ""
+                            Dim lEntity As String
+                            With dtpicker
+                                ' The initialisers take a DateTimePicker, so a temporary one
+                                ' carries the date and is disposed afterwards.
+                                .Value = dgAcquisitionI.Rows(e.RowIndex).Cells("Trx_Date").Value
+                            End With
+                            lacquisitionType = dgAcquisitionI.Rows(e.RowIndex).Cells("PreAcqType").Value
+                            lEntity = dgAcquisitionI.Rows(e.RowIndex).Cells("EntityHistoryCode").Value
+                            ' This call fills numAcqRate first, because its text is passed to the
+                            ' grid initialiser on the next line.
+                            pclsWAcquisitionGoodwill.gf_IntializeForm(cboEntity, dtpicker, lacquisitionType, numAcqRate)
+                            pclsWProcessOBTB.gf_WizardAcqInitialize(dgAcquisitionII, cboEntity, dtpicker, lacquisitionType, numAcqRate.Text, , lEntity)
+                            With dgAcquisitionII
+                                ' Rate, Debit and Credit are derived from numAcqRate, so they are
+                                ' locked against direct edits.
+                                .Columns("Rate").ReadOnly = True
+                                .Columns("Debit").ReadOnly = True
+                                .Columns("Credit").ReadOnly = True
+                            End With
+                            dtpicker.Dispose()
+                        End If
+                    End If
+            End Select
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Private Sub chkCostCheck_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkCostCheck.CheckedChanged
+        Dim intCtr As Integer
+        numCost.Text = 0
+        numInvestmentCost.Text = 0
+        numSharePurchase.Text = 0
+        numShareMI.Text = 0
+
+        ' Ticking selects every row and recomputes the totals. Unticking only clears the row
+        ' ticks, and the totals stay at the 0 set above.
+        If chkCostCheck.Checked Then
+            For intCtr = 0 To dgInvestment.RowCount - 1
+                dgInvestment.Rows(intCtr).Cells(10).Value = True
+                numCost.Text = CDbl(numCost.Text) + CDbl(dgInvestment.Rows(intCtr).Cells("EntityAssociateCost").Value)
+                numInvestmentCost.Text = CDbl(numInvestmentCost.Text) + CDbl(dgInvestment.Rows(intCtr).Cells("ForexInvestmentCost").Value)
+                numSharePurchase.Text = CDbl(numSharePurchase.Text) + CDbl(dgInvestment.Rows(intCtr).Cells("NoOfSharePurchased").Value)
+            Next
+            numCost.Text = clsExtended.FormatNumber(numCost.Text, False)
+            numInvestmentCost.Text = clsExtended.FormatNumber(numInvestmentCost.Text, False)
+            numSharePurchase.Text = clsExtended.FormatNumber(numSharePurchase.Text, False)
+            numShareMI.Text = numShareholding.Text - numSharePurchase.Text
+            numShareMI.Text = clsExtended.FormatNumber(numShareMI.Text, False)
+
+        Else
+            For intCtr = 0 To dgInvestment.RowCount - 1
+                dgInvestment.Rows(intCtr).Cells(10).Value = False
+            Next
+        End If
+    End Sub
+
+    Private Sub chkShareCheck_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkShareCheck.CheckedChanged
+        Dim intCtr As Integer
+        numShareholding.Text = 0
+
+        ' Ticking selects every row and sums all shares issued. Unticking clears the row ticks and
+        ' leaves the total at 0.
+        If chkShareCheck.Checked Then
+            For intCtr = 0 To dgShareholding.RowCount - 1
+                dgShareholding.Rows(intCtr).Cells(5).Value = True
+                numShareholding.Text = CDbl(numShareholding.Text) + CDbl(dgShareholding.Rows(intCtr).Cells("TotalShareIssued").Value)
+                numShareholding.Text = clsExtended.FormatNumber(numShareholding.Text, False)
+                numSharesIssue.Text = numShareholding.Text
+            Next
+
+        Else
+            For intCtr = 0 To dgShareholding.RowCount - 1
+                dgShareholding.Rows(intCtr).Cells(5).Value = False
+            Next
+        End If
+    End Sub
+
+    Private Sub numCost_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles numCost.Validated
+        ' Each numeric box is normalised through IsDBNumberNull and then reformatted when it loses
+        ' focus.
+        numCost.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(numCost.Text), False)
+    End Sub
+
+    Private Sub numInvestmentCost_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles numInvestmentCost.Validated
+        numInvestmentCost.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(numInvestmentCost.Text), False)
+    End Sub
+
+    Private Sub numSharePurchase_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles numSharePurchase.Validated
+        numSharePurchase.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(numSharePurchase.Text), False)
+    End Sub
+
+    Private Sub numShareMI_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles numShareMI.Validated
+        numShareMI.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(numShareMI.Text), False)
+    End Sub
+
+    Private Sub numShareholding_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles numShareholding.Validated
+        numShareholding.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(numShareholding.Text), False)
+        ' Shares issued always mirrors the shareholding total.
+        numSharesIssue.Text = numShareholding.Text
+
+    End Sub
+
+    Private Sub numAcqRate_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles numAcqRate.TextChanged
+        Dim lCtr As Integer
+        With dgAcquisitionII
+            If .Rows.Count > 0 Then
+                For lCtr = 0 To .Rows.Count - 1
+                    With .Rows(lCtr)
+                        ' Any change to the acquisition rate reprices every row. Debit and credit
+                        ' are the foreign amounts times the rate, rounded to 0 decimals: 1,000 ×
+                        ' 3.25 gives 3,250.
+                        .Cells("Rate").Value = clsExtended.IsDBNumberNull(numAcqRate.Text)
+                        .Cells("Debit").Value = FormatNumber(clsExtended.IsDBNumberNull(.Cells("Forex_Debit").Value) * clsExtended.IsDBNumberNull(.Cells("Rate").Value), 0)
+                        .Cells("Credit").Value = FormatNumber(clsExtended.IsDBNumberNull(.Cells("Forex_Credit").Value) * clsExtended.IsDBNumberNull(.Cells("Rate").Value), 0)
+                    End With
+                Next
+            End If
+        End With
+    End Sub
+
+#End Region
+#Region "Wizard"
+    Private Sub WizardSubsi_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardSubsi.CloseFromBack
+        ' Going back from this page returns to the intro with cancel turned off.
+        WizardStep0.NextTo(WizardIntro) : WizardStep0.IsCancel = False
+    End Sub
+
+    Private Sub WizardSubsi_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardSubsi.CloseFromNext
+        ' Old error markers are cleared first. The checks then run in order, and the first failure
+        ' keeps the wizard on this page.
+        ErrorProvider.Clear()
+
+        If cboEntity.Text = "" Then
+            ErrorProvider.SetError(cboEntity, clsError.resourcesError.GetString("InvalidcboEntity"))
+            WizardSubsi.IsValidating = False
+        ElseIf cboGroup.Text = "" Then
+            ErrorProvider.SetError(cboGroup, clsError.resourcesError.GetString("InvalidcboInvest"))
+            WizardSubsi.IsValidating = False
+        ElseIf txtAggregateCode2.Text = "" Then
+            ErrorProvider.SetError(txtAggregateCode2, clsError.resourcesError.GetString("InvalidAggregateCode2"))
+            WizardSubsi.IsValidating = False
+        ElseIf Not clsData.gf_ValidateYearLock(ErrorProvider, cboPeriod) Then
+            WizardSubsi.IsValidating = False
+        Else
+            WizardSubsi.IsValidating = True
+            WizardStep0.NextTo(WizardShareIssue) : WizardStep0.IsCancel = True
+        End If
+    End Sub
+
+    Private Sub WizardShareIssue_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardShareIssue.ShowFromNext
+        Try
+            ' The shareholding grid is loaded only once, so returning to this page keeps the
+            ' user's ticks.
+            If dgShareholding.RowCount > 0 Then
+                Exit Sub
+            End If
+            pclsTrxEntityTotalShareIssued.gf_IntializeForm(dgShareholding, cboEntity)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WizardShareIssue_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardShareIssue.CloseFromNext
+        Try
+            ' The total shares issued must be positive before moving on to the investment page.
+            If clsExtended.IsDBNumberNull(numShareholding.Text) <= 0 Then
+                ErrorProvider.SetError(numShareholding, clsError.resourcesError.GetString("InvalidTotSharedIssued"))
+                WizardShareIssue.IsValidating = False
+                Exit Sub
+            Else
+                WizardInvestment.IsValidating = True
+                WizardStep0.NextTo(WizardInvestment)
+                WizardStep0.IsCancel = True
+            End If
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Private Sub WizardShareIssue_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardShareIssue.CloseFromBack
+        WizardStep0.NextTo(WizardSubsi) : WizardStep0.IsCancel = True
+
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,117 @@
+Option Strict Off
+Option Explicit On
+Imports FMergeBusiness
+Imports FMergeBusiness.clsExtended
+Imports DrateTix.UI.Wizard
+Imports DrateTix
+Partial Public Class W_PiecemealAssociatedDisposal
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Checks the three OCI lines in a fixed order (write-off, reserve, other goodwill) and stops
+    ''' at the first error, so only one field is flagged at a time and the wizard stays on this page
+    ''' until it is fixed.
+    ''' </summary>
+    Private Sub WizardOCI_CloseFromNext(ByVal sender As System.Object, ByVal e As PageEventArgs) Handles WizardOCI.CloseFromNext
+        Try
+            ErrorProvider.Clear()
+            Dim blnHaveData As Boolean
+            ' A line needs an account and sub-category only when its amount or its tax is
+            ' non-zero; a line left at zero on both passes with the lookups empty.
+            blnHaveData = (IsDBNumberNull(numWriteOff.Text) <> 0 Or IsDBNumberNull(numWriteOffTax.Text) <> 0)
+            If blnHaveData Then
+                ' The account is checked before the sub-category, so when both are empty only the
+                ' account gets the error mark.
+                If cboGoodwill.Text.Trim = "" Then
+                    ErrorProvider.SetError(cboGoodwill, clsError.resourcesError.GetString("NoLevelFourCOA"))
+                    ' The page stays invalid and the move to the progress page below is skipped.
+                    WizardOCI.IsValidating = False
+                    Exit Sub
+                ElseIf cboWriteOffOCISub.Text.Trim = "" Then
+                    ErrorProvider.SetError(cboWriteOffOCISub, clsError.resourcesError.GetString("InvalidOCISubCat"))
+                    WizardOCI.IsValidating = False
+                    Exit Sub
+                End If
+            End If
+            blnHaveData = (IsDBNumberNull(numReserve.Text) <> 0 Or IsDBNumberNull(numReserveTax.Text) <> 0)
+            If blnHaveData Then
+                If cboReserve.Text.Trim = "" Then
+                    ErrorProvider.SetError(cboReserve, clsError.resourcesError.GetString("NoLevelFourCOA"))
+                    WizardOCI.IsValidating = False
+                    Exit Sub
+                ElseIf cboReserveOCISub.Text.Trim = "" Then
+                    ErrorProvider.SetError(cboReserveOCISub, clsError.resourcesError.GetString("InvalidOCISubCat"))
+                    WizardOCI.IsValidating = False
+                    Exit Sub
+                End If
+            End If
+            blnHaveData = (IsDBNumberNull(numOtherGoodwill.Text) <> 0 Or IsDBNumberNull(numOtherGoodwillTax.Text) <> 0)
+            If blnHaveData Then
+                If cboOtherGoodwill.Text.Trim = "" Then
+                    ErrorProvider.SetError(cboOtherGoodwill, clsError.resourcesError.GetString("NoLevelFourCOA"))
+                    WizardOCI.IsValidating = False
+                    Exit Sub
+                ElseIf cboOtherGoodwillOCISub.Text.Trim = "" Then
+                    ErrorProvider.SetError(cboOtherGoodwillOCISub, clsError.resourcesError.GetString("InvalidOCISubCat"))
+                    WizardOCI.IsValidating = False
+                    Exit Sub
+                End If
+            End If
+            ' Only reached when every line with an amount or tax has both lookups filled.
+            WizardOCI.IsValidating = True
+            WizardStep0.NextTo(WizardProgress)
+            WizardStep0.IsCancel = True
+        Catch ex As Exception
+
+        End Try
+    End Sub
+    Private Sub WizardProgress_CloseFromBack(ByVal sender As System.Object, ByVal e As PageEventArgs)
+        ' Clears marks from an earlier pass so they do not show again on the OCI page.
+        ErrorProvider.Clear()
+        WizardStep0.NextTo(WizardOCI)
+        WizardStep0.IsCancel = True
+    End Sub
+    Private Sub WizardProgress_ShowFromNext(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Try
+            ' The result grid is set up before the journal is generated, since gf_Generate_Journal
+            ' receives it.
+            pclsWProcessOBTB.gf_WizardAcqInitialize(dgResult, cboEntity, Nothing, Nothing, 0, "", "")
+            dgResult.Enabled = False
+            '++ 05/01/2009 + Start
+            'setup W for OCI
+            pclsWOCIMinorityShareofProfit.gf_IntializeForm(dgOCIResult)
+            dgOCIResult.ReadOnly = True
+            '++ 05/01/2009 + ENd
+            iFinGoodWillCode = 0
+            numPercentage = 0.0
+            '++ 20090219 + Start
+            Dim numOCIAmt As Double = 0
+            ' Net OCI is the amount total less the tax total, e.g. 10,000 - 2,500 = 7,500. It is
+            ' written to txtResultOCI before gf_Generate_Journal, which receives that box.
+            numOCIAmt = IsDBNumberNull(numOCIAmountTotal.Text) - IsDBNumberNull(numOCITaxTotal.Text)
+            txtResultOCI.Text = FormatNumber(IsDBNumberNull(numOCIAmt))
+            '++ 20090219 + Start
+            pclsWPiecemealAssociatedDisposal.gf_Generate_Journal(dgAcquisitionII, dgJournalII, numNoofshareP, numShareDisp, numCostDisp, dgResult, cboGain, numDisposalProceed, numPercentage, numGainLossDisposal, _
+            cboPnlCOA, cboInvestmentCOA, iFinGoodWillCode, numdgAcquistionInvest, numdgJournalInvest, numInvestResult, txtResultOCI)
+            ' Runs after the journal is generated, since it receives the same gain/loss figure and
+            ' goodwill code.
+            pclsWPiecemealAssociatedDisposal.gf_IntializeForm(numDisposalProceed, txtDisposalProceed, txtCostofInvestment, numCostDisp, txtDisposalCompany, dgResult, txtAcquisition, txtDisposalGroup, numGainLossDisposal, iFinGoodWillCode, txtResultOCI)
+            ' Disabled again after both calls that take dgResult, so the review grid stays
+            ' read-only.
+            dgResult.Enabled = False
+
+            ' Fills the OCI review grid from the same lookups and amounts checked when leaving the
+            ' OCI page.
+            pclsWDisposalGainLoss.gf_InitializeOCIResult(dgOCIResult, cboWriteOffOCISub, numWriteOff, numWriteOffTax, Nothing, cboReserveOCISub, numReserve, numReserveTax, Nothing, cboOtherGoodwillOCISub, numOtherGoodwill, numOtherGoodwillTax, Nothing)
+
+            With dgResult
+                ' Columns are found by name, so this runs last, once the grid has been set up.
+                .Columns("Forex_Debit").Visible = False
+                .Columns("Forex_Credit").Visible = False
+                .Columns("Rate").Visible = False
+            End With
+        Catch ex As Exception
+
+        End Try
+    End Sub
+End Class

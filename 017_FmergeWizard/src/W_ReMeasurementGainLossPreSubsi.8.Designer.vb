@@ -1,0 +1,57 @@
+Partial Class W_ReMeasurementGainLossPreSubsi
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblSelectOCICode As System.Windows.Forms.Label
+    Friend WithEvents lblSelectOCICodeLine As System.Windows.Forms.Label
+    Friend WithEvents cboOtherGoodwillOCISub As DrateTix.FMerge_LookUp
+    Friend WithEvents cboReserveOCISub As DrateTix.FMerge_LookUp
+    Friend WithEvents cboWriteOffOCISub As DrateTix.FMerge_LookUp
+    Friend WithEvents cboOtherGoodwill As DrateTix.FMerge_LookUp
+    Friend WithEvents numReserve As DrateTix.FMerge_NumberBox
+    Friend WithEvents numWriteOff As DrateTix.FMerge_NumberBox
+    Friend WithEvents cboReserve As DrateTix.FMerge_LookUp
+    Friend WithEvents lblAccountCode As System.Windows.Forms.Label
+    Friend WithEvents cboGoodwill As DrateTix.FMerge_LookUp
+    Friend WithEvents numOtherGoodwill As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblOCISubCat As System.Windows.Forms.Label
+    Friend WithEvents lblGainLossNCIPortion As System.Windows.Forms.Label
+    Friend WithEvents dgOCIResult As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblTax As System.Windows.Forms.Label
+    Friend WithEvents numOtherGoodwillTax As DrateTix.FMerge_NumberBox
+    Friend WithEvents numReserveTax As DrateTix.FMerge_NumberBox
+    Friend WithEvents numWriteOffTax As DrateTix.FMerge_NumberBox
+    Friend WithEvents rbtnManual As System.Windows.Forms.RadioButton
+    Friend WithEvents rbtnAuto As System.Windows.Forms.RadioButton
+    Friend WithEvents btnOtherGoodwill As VbPowerPack.ImageButton
+    Friend WithEvents btnReserve As VbPowerPack.ImageButton
+    Friend WithEvents btnWriteOff As VbPowerPack.ImageButton
+    Friend WithEvents WizardRemainShares As DrateTix.UI.Wizard.WizardPage
+    Friend WithEvents Panel21 As System.Windows.Forms.Panel
+    Friend WithEvents lblRemainSharesHeader As System.Windows.Forms.Label
+    Friend WithEvents Panel20 As System.Windows.Forms.Panel
+    Friend WithEvents BlendPanel11 As VbPowerPack.BlendPanel
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label61 As System.Windows.Forms.Label
+    Friend WithEvents Label73 As System.Windows.Forms.Label
+    Friend WithEvents Label83 As System.Windows.Forms.Label
+    Friend WithEvents Label120 As System.Windows.Forms.Label
+    Friend WithEvents Label134 As System.Windows.Forms.Label
+    Friend WithEvents Label143 As System.Windows.Forms.Label
+    Friend WithEvents Label144 As System.Windows.Forms.Label
+    Friend WithEvents Label145 As System.Windows.Forms.Label
+    Friend WithEvents Label67 As System.Windows.Forms.Label
+    Friend WithEvents Label147 As System.Windows.Forms.Label
+    Friend WithEvents Label68 As System.Windows.Forms.Label
+    Friend WithEvents Label156 As System.Windows.Forms.Label
+    Friend WithEvents Label155 As System.Windows.Forms.Label
+    Friend WithEvents Label154 As System.Windows.Forms.Label
+    Friend WithEvents Label152 As System.Windows.Forms.Label
+    Friend WithEvents lblRemainSharesText As System.Windows.Forms.Label
+    Friend WithEvents numRemainTotalRemeasurementCompany As DrateTix.FMerge_NumberBox
+    Friend WithEvents numRemainFVTPL As DrateTix.FMerge_NumberBox
+    Friend WithEvents numRemainImpairmentGoodwill As DrateTix.FMerge_NumberBox
+    Friend WithEvents numRemainPostAcqReserve As DrateTix.FMerge_NumberBox
+    Friend WithEvents numRemainCOI As DrateTix.FMerge_NumberBox
+    Friend WithEvents numFairValueRemain As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblRemainTotalRemeasurementCompany As System.Windows.Forms.Label
+End Class
