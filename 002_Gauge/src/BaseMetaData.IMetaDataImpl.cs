@@ -5,5 +5,5 @@ internal interface IMetaDataImpl
 {
     System.Type MetaDataType { get; }
     int Id { get; set; }
-    SysaVo.ChartFX.Base.IPersistable NewMetaDataImpl { get; }
+    ChartFX.WinForms.Internal.IPersistable NewMetaDataImpl { get; }
 }

@@ -2,7 +2,7 @@ using System;
 using System.Runtime.Serialization;
 using System.Globalization;
 using System.Reflection;
-using SysaVo.ChartFX.Base;
+using ChartFX.WinForms.Internal;
 
 /// <summary>
 /// Shared state for the writer: element markers, flags, file mask and version, and culture.

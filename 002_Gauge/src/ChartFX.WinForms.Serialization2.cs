@@ -2,7 +2,7 @@ using System;
 using System.Runtime.Serialization;
 using System.Globalization;
 using System.Reflection;
-using SysaVo.ChartFX.Base;
+using ChartFX.WinForms.Internal;
 using Gdi = System.Drawing;
 
 /// <summary>

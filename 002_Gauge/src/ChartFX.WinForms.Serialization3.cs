@@ -7,7 +7,7 @@ using System.Runtime.InteropServices;
 using System.Runtime.Serialization;
 using System.Drawing.Imaging;
 using Gdi = System.Drawing;
-using SysaVo.ChartFX.Base;
+using ChartFX.WinForms.Internal;
 
 internal sealed class PersistWriter : PersistBase2, IPersistBase
 {

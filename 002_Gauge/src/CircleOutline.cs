@@ -12,7 +12,7 @@ internal sealed class CircleOutline : ElementBase
 		this.color = outlineColor;
 	}
 
-	protected override void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics)
+	protected override void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics)
 	{
 		using (Pen pen = new Pen(Color.FromArgb(50, this.color), 0.05f))
 		{

@@ -36,7 +36,7 @@ internal sealed class DashedRectangle : ElementBase
 		this.alpha = alpha;
 	}
 
-	protected override void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics)
+	protected override void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics)
 	{
 		using (Pen pen = new Pen(Color.FromArgb(this.alpha, this.color), this.lineWidth))
 		{

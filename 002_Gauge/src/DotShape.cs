@@ -15,7 +15,7 @@ internal sealed class DotShape : ElementBase
 		this.color = color;
 	}
 
-	protected override void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics)
+	protected override void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics)
 	{
 		GaugeHeaderSerializer.b(graphics, this.location, this.crossWidth, this.color);
 	}

@@ -9,7 +9,7 @@ using System.Reflection;
 using System.Resources;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
-using SysaVo.ChartFX.Base;
+using ChartFX.WinForms.Internal;
 
 /// <summary>
 /// Static helpers for drawing, parsing, layout, clipboard and dialogs; the private constructor

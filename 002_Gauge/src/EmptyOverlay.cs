@@ -16,7 +16,7 @@ internal sealed class EmptyOverlay : IOverlay
 		return Rectangle.Empty;
 	}
 
-	public void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics)
+	public void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics)
 	{
 	}
 

@@ -25,7 +25,7 @@ internal sealed class FilledPath : ElementBase
 		base.Dispose();
 	}
 
-	protected override void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics)
+	protected override void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics)
 	{
 		using (Brush brush = new SolidBrush(Color.FromArgb(this.alpha, this.color)))
 		{

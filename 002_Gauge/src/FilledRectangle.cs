@@ -22,7 +22,7 @@ internal sealed class FilledRectangle : ElementBase
 	{
 	}
 
-	protected override void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics)
+	protected override void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics)
 	{
 		// The brush colour is read from the colourable on every draw, so later colour changes show
 		// up on the next paint.

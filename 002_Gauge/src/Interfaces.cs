@@ -276,7 +276,7 @@ internal interface IBindingAdapter
     BindableMemberCollection GetBindingItems { get; }
 }
 
-internal interface IPathFillStyle : IFillStyle, SysaVo.ChartFX.Base.IPersistable
+internal interface IPathFillStyle : IFillStyle, ChartFX.WinForms.Internal.IPersistable
 {
     bool IsClosed { get; }
     GraphicsPath CreatePath();
@@ -289,7 +289,7 @@ internal interface IOverlay : IDisposable
 {
     bool IsEmpty { get; }
     Rectangle Bounds();
-    void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics);
+    void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics);
     void AddPath(ContainerNode node, GraphicsPath path, Matrix matrix);
     void Register(ContainerNode node);
 }

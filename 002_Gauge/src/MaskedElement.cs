@@ -1,6 +1,6 @@
 using ChartFX.WinForms.Gauge.HitDetection;
 using ChartFX.WinForms.Gauge.VectorialEngine;
-using SysaVo.ChartFX.Base;
+using ChartFX.WinForms.Internal;
 using System;
 using System.Collections;
 using System.Drawing;
@@ -232,7 +232,7 @@ internal class MaskedElement : ElementBase, IMaskable
 		}
 	}
 
-	protected override void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics)
+	protected override void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics)
 	{
 		GraphicsState state = graphics.Save();
 		System.Drawing.Drawing2D.Matrix matrix = graphics.Transform;

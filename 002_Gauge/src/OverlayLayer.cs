@@ -30,7 +30,7 @@ internal class OverlayLayer : IOverlay
 		this.entries.Clear();
 	}
 
-	public void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics)
+	public void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics)
 	{
 		GraphicsState state = graphics.Save();
 		System.Drawing.Drawing2D.Matrix matrix = new System.Drawing.Drawing2D.Matrix();

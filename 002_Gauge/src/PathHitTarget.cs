@@ -1,5 +1,5 @@
 using System;
-using DravoTec.WinForms.Gauge.HitDetection;
+using ChartFX.WinForms.Gauge.HitDetection;
 using System.Drawing.Drawing2D;
 
 
@@ -41,7 +41,7 @@ internal abstract class PathHitTarget : IHitTestTargetBoundable, ICloneable, IDi
 
 
 
-    IHitTestTarget DravoTec.WinForms.Gauge.HitDetection.IHitTestTargetBoundable.Target
+    IHitTestTarget ChartFX.WinForms.Gauge.HitDetection.IHitTestTargetBoundable.Target
     {
         get
         {

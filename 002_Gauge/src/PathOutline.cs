@@ -26,7 +26,7 @@ internal sealed class PathOutline : ElementBase
 		this.path.Dispose();
 	}
 
-	protected override void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics)
+	protected override void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics)
 	{
 		using (Pen pen = new Pen(this.color, this.lineWidth))
 		{

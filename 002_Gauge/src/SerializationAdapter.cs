@@ -4,7 +4,7 @@ using System.Reflection;
 using System.Globalization;
 using System.Collections;
 using System.Runtime.Serialization;
-using SysaVo.ChartFX.Base;
+using ChartFX.WinForms.Internal;
 using System.Drawing;
 
 /// <summary>
@@ -249,7 +249,7 @@ internal sealed class NullPersist : IPersistBase
 		return true;
 	}
 
-	bool IPersistBase.Serialize( string name, ref Image value, SysaVo.ChartFX.Base.ObjFlags flags )
+	bool IPersistBase.Serialize( string name, ref Image value, ChartFX.WinForms.Internal.ObjFlags flags )
 	{
 		return true;
 	}
@@ -274,7 +274,7 @@ internal sealed class NullPersist : IPersistBase
 		return ( this as IPersistBase ).Serialize( name, ref value, 0 );
 	}
 
-	public object SerializeAsFont( string name, object value, SysaVo.ChartFX.Base.ObjFlags flags )
+	public object SerializeAsFont( string name, object value, ChartFX.WinForms.Internal.ObjFlags flags )
 	{
 		return value;
 	}

@@ -13,7 +13,7 @@ internal sealed class TextLabel : ElementBase
 		this.text = nText;
 	}
 
-	protected override void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics)
+	protected override void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics)
 	{
 		GraphicsState graphicsState = graphics.Save();
 		// Flips the Y axis so the text is drawn upright under a transform whose Y axis points up.

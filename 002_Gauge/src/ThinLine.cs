@@ -12,7 +12,7 @@ internal sealed class ThinLine : ElementBase
 		this.to = ptTo;
 	}
 
-	protected override void Draw(SysaVo.ChartFX.Base.IGraphicsEx graphics)
+	protected override void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics)
 	{
 		// Faint line with a fixed width of 0.05 in world units, scaled by the current transform.
 		using (Pen pen = new Pen(Color.FromArgb(50, Color.Black), 0.05f))

@@ -21,11 +21,11 @@ Public Class Rpt_Container
 
         ''' <summary>
         ''' This must run before GetString. The manager is shared across all instances and is
-        ''' created from the "FmergeReport.Resources" base name in this assembly.
+        ''' created from the "MelbeTor.Resources" base name in this assembly.
         ''' </summary>
         Public Shared Sub InitializeResources()
             Dim objAssembly As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-            gResourcesManager = New Resources.ResourceManager("FmergeReport.Resources", objAssembly)
+            gResourcesManager = New Resources.ResourceManager("MelbeTor.Resources", objAssembly)
             ' Resource keys are matched without regard to case.
             gResourcesManager.IgnoreCase = True
         End Sub

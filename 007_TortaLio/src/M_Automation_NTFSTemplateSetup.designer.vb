@@ -25,16 +25,16 @@ Partial Class M_Automation_NTFSTemplateSetup
         Me.rbtnExport = New System.Windows.Forms.RadioButton
         Me.rbtnImport = New System.Windows.Forms.RadioButton
         Me.btnBrowse = New System.Windows.Forms.Button
-        Me.txtDefaultLoc = New DrateTix.DralaNor_TextBox
+        Me.txtDefaultLoc = New DrateTix.FMerge_TextBox
         Me.lblLocation = New System.Windows.Forms.Label
         Me.ProgressBar = New System.Windows.Forms.ProgressBar
         Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog
         Me.chkDefaultName = New System.Windows.Forms.CheckBox
         Me.lblFileName = New System.Windows.Forms.Label
-        Me.txtFileName = New DrateTix.DralaNor_TextBox
+        Me.txtFileName = New DrateTix.FMerge_TextBox
         Me.pnlCheckBox = New System.Windows.Forms.Panel
         Me.chkAllowReimport = New System.Windows.Forms.CheckBox
-        Me.cboTemplate = New DrateTix.DralaNor_LookUp
+        Me.cboTemplate = New DrateTix.FMerge_LookUp
         Me.lblTemplate = New System.Windows.Forms.Label
         Me.tabInfomation.SuspendLayout()
         Me.tabpSummary.SuspendLayout()
@@ -136,7 +136,7 @@ Partial Class M_Automation_NTFSTemplateSetup
         'txtDefaultLoc
         '
         Me.txtDefaultLoc.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtDefaultLoc.DataType = DrateTix.DralaNor_TextBox.intDataType.VarChar
+        Me.txtDefaultLoc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDefaultLoc.Enabled = False
         Me.txtDefaultLoc.Location = New System.Drawing.Point(122, 57)
         Me.txtDefaultLoc.Name = "txtDefaultLoc"
@@ -189,7 +189,7 @@ Partial Class M_Automation_NTFSTemplateSetup
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.DralaNor_TextBox.intDataType.VarChar
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(122, 85)
         Me.txtFileName.Name = "txtFileName"
         Me.txtFileName.Size = New System.Drawing.Size(326, 20)
@@ -222,7 +222,7 @@ Partial Class M_Automation_NTFSTemplateSetup
         Me.cboTemplate.assemblyName = Nothing
         Me.cboTemplate.BackColor = System.Drawing.Color.Transparent
         Me.cboTemplate.ConnectionString = Nothing
-        Me.cboTemplate.DataType = DrateTix.DralaNor_LookUp.intDataType.VarChar
+        Me.cboTemplate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTemplate.DecimalPoint = 0
         Me.cboTemplate.IncludeField = Nothing
         Me.cboTemplate.IncludeID = False
@@ -231,7 +231,7 @@ Partial Class M_Automation_NTFSTemplateSetup
         Me.cboTemplate.MaxLength = Nothing
         Me.cboTemplate.Name = "cboTemplate"
         Me.cboTemplate.OrderBy = Nothing
-        Me.cboTemplate.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.StoreProcedure
+        Me.cboTemplate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboTemplate.ReturnValue = Nothing
         Me.cboTemplate.RowsPerPage = 0
         Me.cboTemplate.SetQuerry = Nothing
@@ -271,15 +271,15 @@ Partial Class M_Automation_NTFSTemplateSetup
     Friend WithEvents rbtnExport As System.Windows.Forms.RadioButton
     Friend WithEvents rbtnImport As System.Windows.Forms.RadioButton
     Friend WithEvents btnBrowse As System.Windows.Forms.Button
-    Friend WithEvents txtDefaultLoc As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtDefaultLoc As DrateTix.FMerge_TextBox
     Friend WithEvents lblLocation As System.Windows.Forms.Label
     Friend WithEvents ProgressBar As System.Windows.Forms.ProgressBar
     Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
     Friend WithEvents chkDefaultName As System.Windows.Forms.CheckBox
     Friend WithEvents lblFileName As System.Windows.Forms.Label
     Friend WithEvents pnlCheckBox As System.Windows.Forms.Panel
-    Friend WithEvents txtFileName As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtFileName As DrateTix.FMerge_TextBox
     Friend WithEvents chkAllowReimport As System.Windows.Forms.CheckBox
     Friend WithEvents lblTemplate As System.Windows.Forms.Label
-    Friend WithEvents cboTemplate As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboTemplate As DrateTix.FMerge_LookUp
 End Class

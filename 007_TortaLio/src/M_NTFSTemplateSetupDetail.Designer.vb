@@ -168,7 +168,7 @@ Partial Class M_NTFSTemplateSetupDetail
         Me.cboType.assemblyName = Nothing
         Me.cboType.BackColor = System.Drawing.Color.Transparent
         Me.cboType.ConnectionString = Nothing
-        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboType.DecimalPoint = 0
         Me.cboType.IncludeField = Nothing
         Me.cboType.IncludeID = False
@@ -177,7 +177,7 @@ Partial Class M_NTFSTemplateSetupDetail
         Me.cboType.MaxLength = Nothing
         Me.cboType.Name = "cboType"
         Me.cboType.OrderBy = Nothing
-        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.lookupColumn_With_Value
+        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboType.ReturnValue = Nothing
         Me.cboType.RowsPerPage = 0
         Me.cboType.SetQuerry = Nothing
@@ -369,7 +369,7 @@ Partial Class M_NTFSTemplateSetupDetail
         Me.cboValuesSetting.assemblyName = Nothing
         Me.cboValuesSetting.BackColor = System.Drawing.Color.Transparent
         Me.cboValuesSetting.ConnectionString = Nothing
-        Me.cboValuesSetting.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboValuesSetting.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboValuesSetting.DecimalPoint = 0
         Me.cboValuesSetting.IncludeField = Nothing
         Me.cboValuesSetting.IncludeID = False
@@ -378,7 +378,7 @@ Partial Class M_NTFSTemplateSetupDetail
         Me.cboValuesSetting.MaxLength = Nothing
         Me.cboValuesSetting.Name = "cboValuesSetting"
         Me.cboValuesSetting.OrderBy = Nothing
-        Me.cboValuesSetting.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.lookupColumn_With_Value
+        Me.cboValuesSetting.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboValuesSetting.ReturnValue = Nothing
         Me.cboValuesSetting.RowsPerPage = 0
         Me.cboValuesSetting.SetQuerry = Nothing
@@ -395,7 +395,7 @@ Partial Class M_NTFSTemplateSetupDetail
         Me.cboForwardOption.assemblyName = Nothing
         Me.cboForwardOption.BackColor = System.Drawing.Color.Transparent
         Me.cboForwardOption.ConnectionString = Nothing
-        Me.cboForwardOption.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboForwardOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboForwardOption.DecimalPoint = 0
         Me.cboForwardOption.IncludeField = Nothing
         Me.cboForwardOption.IncludeID = False
@@ -404,7 +404,7 @@ Partial Class M_NTFSTemplateSetupDetail
         Me.cboForwardOption.MaxLength = Nothing
         Me.cboForwardOption.Name = "cboForwardOption"
         Me.cboForwardOption.OrderBy = Nothing
-        Me.cboForwardOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.lookupColumn_With_Value
+        Me.cboForwardOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboForwardOption.ReturnValue = Nothing
         Me.cboForwardOption.RowsPerPage = 0
         Me.cboForwardOption.SetQuerry = Nothing
@@ -441,7 +441,7 @@ Partial Class M_NTFSTemplateSetupDetail
         Me.cboNature.assemblyName = Nothing
         Me.cboNature.BackColor = System.Drawing.Color.Transparent
         Me.cboNature.ConnectionString = Nothing
-        Me.cboNature.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboNature.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNature.DecimalPoint = 0
         Me.cboNature.IncludeField = Nothing
         Me.cboNature.IncludeID = False
@@ -450,7 +450,7 @@ Partial Class M_NTFSTemplateSetupDetail
         Me.cboNature.MaxLength = Nothing
         Me.cboNature.Name = "cboNature"
         Me.cboNature.OrderBy = Nothing
-        Me.cboNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.lookupColumn_With_Value
+        Me.cboNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNature.ReturnValue = Nothing
         Me.cboNature.RowsPerPage = 0
         Me.cboNature.SetQuerry = Nothing

@@ -72,7 +72,7 @@ Partial Class M_NTFSTemplateSetupRowOption
         Me.cboVisibleOption.assemblyName = Nothing
         Me.cboVisibleOption.BackColor = System.Drawing.Color.Transparent
         Me.cboVisibleOption.ConnectionString = Nothing
-        Me.cboVisibleOption.DataType = DrateTix.FMerge_LookUp.intDataType.NotInteger
+        Me.cboVisibleOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboVisibleOption.DecimalPoint = 0
         Me.cboVisibleOption.IncludeField = Nothing
         Me.cboVisibleOption.IncludeID = False
@@ -81,7 +81,7 @@ Partial Class M_NTFSTemplateSetupRowOption
         Me.cboVisibleOption.MaxLength = Nothing
         Me.cboVisibleOption.Name = "cboVisibleOption"
         Me.cboVisibleOption.OrderBy = Nothing
-        Me.cboVisibleOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboVisibleOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboVisibleOption.ReturnValue = Nothing
         Me.cboVisibleOption.RowsPerPage = 0
         Me.cboVisibleOption.SetQuerry = Nothing
@@ -98,7 +98,7 @@ Partial Class M_NTFSTemplateSetupRowOption
         Me.cboRateOption.assemblyName = Nothing
         Me.cboRateOption.BackColor = System.Drawing.Color.Transparent
         Me.cboRateOption.ConnectionString = Nothing
-        Me.cboRateOption.DataType = DrateTix.FMerge_LookUp.intDataType.NotInteger
+        Me.cboRateOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRateOption.DecimalPoint = 0
         Me.cboRateOption.IncludeField = Nothing
         Me.cboRateOption.IncludeID = False
@@ -107,7 +107,7 @@ Partial Class M_NTFSTemplateSetupRowOption
         Me.cboRateOption.MaxLength = Nothing
         Me.cboRateOption.Name = "cboRateOption"
         Me.cboRateOption.OrderBy = Nothing
-        Me.cboRateOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboRateOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRateOption.ReturnValue = Nothing
         Me.cboRateOption.RowsPerPage = 0
         Me.cboRateOption.SetQuerry = Nothing
@@ -124,7 +124,7 @@ Partial Class M_NTFSTemplateSetupRowOption
         Me.cboRowStyle.assemblyName = Nothing
         Me.cboRowStyle.BackColor = System.Drawing.Color.Transparent
         Me.cboRowStyle.ConnectionString = Nothing
-        Me.cboRowStyle.DataType = DrateTix.FMerge_LookUp.intDataType.NotInteger
+        Me.cboRowStyle.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRowStyle.DecimalPoint = 0
         Me.cboRowStyle.IncludeField = Nothing
         Me.cboRowStyle.IncludeID = False
@@ -133,7 +133,7 @@ Partial Class M_NTFSTemplateSetupRowOption
         Me.cboRowStyle.MaxLength = Nothing
         Me.cboRowStyle.Name = "cboRowStyle"
         Me.cboRowStyle.OrderBy = Nothing
-        Me.cboRowStyle.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboRowStyle.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRowStyle.ReturnValue = Nothing
         Me.cboRowStyle.RowsPerPage = 0
         Me.cboRowStyle.SetQuerry = Nothing
@@ -150,7 +150,7 @@ Partial Class M_NTFSTemplateSetupRowOption
         Me.cboFontStyle.assemblyName = Nothing
         Me.cboFontStyle.BackColor = System.Drawing.Color.Transparent
         Me.cboFontStyle.ConnectionString = Nothing
-        Me.cboFontStyle.DataType = DrateTix.FMerge_LookUp.intDataType.NotInteger
+        Me.cboFontStyle.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFontStyle.DecimalPoint = 0
         Me.cboFontStyle.IncludeField = Nothing
         Me.cboFontStyle.IncludeID = False
@@ -159,7 +159,7 @@ Partial Class M_NTFSTemplateSetupRowOption
         Me.cboFontStyle.MaxLength = Nothing
         Me.cboFontStyle.Name = "cboFontStyle"
         Me.cboFontStyle.OrderBy = Nothing
-        Me.cboFontStyle.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboFontStyle.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFontStyle.ReturnValue = Nothing
         Me.cboFontStyle.RowsPerPage = 0
         Me.cboFontStyle.SetQuerry = Nothing

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_NTFS_CategoryType
-    Inherits TortaLio.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -87,7 +87,7 @@ Partial Class M_NTFS_CategoryType
         'txtMainCategoryCode
         '
         Me.txtMainCategoryCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtMainCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.CodeData
+        Me.txtMainCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtMainCategoryCode.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtMainCategoryCode.Location = New System.Drawing.Point(168, 75)
         Me.txtMainCategoryCode.MaxLength = 8
@@ -141,7 +141,7 @@ Partial Class M_NTFS_CategoryType
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.CodeData
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(168, 113)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

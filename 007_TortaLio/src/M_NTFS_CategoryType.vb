@@ -1,5 +1,5 @@
 Public Class M_NTFS_CategoryType
-    Inherits TortaLio.bsForm
+    Inherits DrateTix.bsForm
     Private pclsMNotesCategoryType As New clsMNotesCategoryType
     Dim sFinCategoryTypeCode As String
     Dim mblnDirty As FMergeBusiness.clsData.Modified

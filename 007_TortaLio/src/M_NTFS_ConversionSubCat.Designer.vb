@@ -111,7 +111,7 @@ Partial Class M_NTFS_ConversionSubCat
         'txtSubCategoryCode
         '
         Me.txtSubCategoryCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtSubCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.FMerge_Anything
+        Me.txtSubCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtSubCategoryCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSubCategoryCode.Location = New System.Drawing.Point(312, 149)
         Me.txtSubCategoryCode.MaxLength = 8
@@ -167,7 +167,7 @@ Partial Class M_NTFS_ConversionSubCat
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.FMerge_Anything
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(312, 176)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -203,7 +203,7 @@ Partial Class M_NTFS_ConversionSubCat
         Me.cboNTFSConversion.assemblyName = "TortaLio"
         Me.cboNTFSConversion.BackColor = System.Drawing.Color.Transparent
         Me.cboNTFSConversion.ConnectionString = Nothing
-        Me.cboNTFSConversion.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Anything
+        Me.cboNTFSConversion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNTFSConversion.DecimalPoint = 0
         Me.cboNTFSConversion.IncludeField = Nothing
         Me.cboNTFSConversion.IncludeID = False
@@ -212,7 +212,7 @@ Partial Class M_NTFS_ConversionSubCat
         Me.cboNTFSConversion.MaxLength = Nothing
         Me.cboNTFSConversion.Name = "cboNTFSConversion"
         Me.cboNTFSConversion.OrderBy = Nothing
-        Me.cboNTFSConversion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DataBase
+        Me.cboNTFSConversion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNTFSConversion.ReturnValue = Nothing
         Me.cboNTFSConversion.RowsPerPage = 0
         Me.cboNTFSConversion.SetQuerry = Nothing
@@ -251,7 +251,7 @@ Partial Class M_NTFS_ConversionSubCat
         Me.cboMainCategory.assemblyName = "TortaLio"
         Me.cboMainCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboMainCategory.ConnectionString = Nothing
-        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Anything
+        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMainCategory.DecimalPoint = 0
         Me.cboMainCategory.IncludeField = Nothing
         Me.cboMainCategory.IncludeID = False
@@ -260,7 +260,7 @@ Partial Class M_NTFS_ConversionSubCat
         Me.cboMainCategory.MaxLength = Nothing
         Me.cboMainCategory.Name = "cboMainCategory"
         Me.cboMainCategory.OrderBy = Nothing
-        Me.cboMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DataBase
+        Me.cboMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMainCategory.ReturnValue = Nothing
         Me.cboMainCategory.RowsPerPage = 0
         Me.cboMainCategory.SetQuerry = Nothing
@@ -288,7 +288,7 @@ Partial Class M_NTFS_ConversionSubCat
         Me.cboSubCategory.assemblyName = "TortaLio"
         Me.cboSubCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboSubCategory.ConnectionString = Nothing
-        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Anything
+        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSubCategory.DecimalPoint = 0
         Me.cboSubCategory.IncludeField = Nothing
         Me.cboSubCategory.IncludeID = False
@@ -297,7 +297,7 @@ Partial Class M_NTFS_ConversionSubCat
         Me.cboSubCategory.MaxLength = Nothing
         Me.cboSubCategory.Name = "cboSubCategory"
         Me.cboSubCategory.OrderBy = Nothing
-        Me.cboSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DataBase
+        Me.cboSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSubCategory.ReturnValue = Nothing
         Me.cboSubCategory.RowsPerPage = 0
         Me.cboSubCategory.SetQuerry = Nothing

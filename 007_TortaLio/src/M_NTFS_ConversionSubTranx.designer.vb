@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_NTFS_ConversionSubTranx
-    Inherits FMergeBusiness.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -111,7 +111,7 @@ Partial Class M_NTFS_ConversionSubTranx
         'txtSubCategoryCode
         '
         Me.txtSubCategoryCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtSubCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtSubCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtSubCategoryCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSubCategoryCode.Location = New System.Drawing.Point(321, 152)
         Me.txtSubCategoryCode.MaxLength = 8
@@ -166,7 +166,7 @@ Partial Class M_NTFS_ConversionSubTranx
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(321, 180)
         Me.txtDescription.MaxLength = 200
         Me.txtDescription.Name = "txtDescription"
@@ -202,7 +202,7 @@ Partial Class M_NTFS_ConversionSubTranx
         Me.cboSubCategory.assemblyName = "TortaLio"
         Me.cboSubCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboSubCategory.ConnectionString = Nothing
-        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSubCategory.DecimalPoint = 0
         Me.cboSubCategory.IncludeField = Nothing
         Me.cboSubCategory.IncludeID = False
@@ -211,7 +211,7 @@ Partial Class M_NTFS_ConversionSubTranx
         Me.cboSubCategory.MaxLength = Nothing
         Me.cboSubCategory.Name = "cboSubCategory"
         Me.cboSubCategory.OrderBy = Nothing
-        Me.cboSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.cboSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSubCategory.ReturnValue = Nothing
         Me.cboSubCategory.RowsPerPage = 0
         Me.cboSubCategory.SetQuerry = Nothing
@@ -250,7 +250,7 @@ Partial Class M_NTFS_ConversionSubTranx
         Me.cboMainCategory.assemblyName = "TortaLio"
         Me.cboMainCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboMainCategory.ConnectionString = Nothing
-        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMainCategory.DecimalPoint = 0
         Me.cboMainCategory.IncludeField = Nothing
         Me.cboMainCategory.IncludeID = False
@@ -259,7 +259,7 @@ Partial Class M_NTFS_ConversionSubTranx
         Me.cboMainCategory.MaxLength = Nothing
         Me.cboMainCategory.Name = "cboMainCategory"
         Me.cboMainCategory.OrderBy = Nothing
-        Me.cboMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.cboMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMainCategory.ReturnValue = Nothing
         Me.cboMainCategory.RowsPerPage = 0
         Me.cboMainCategory.SetQuerry = Nothing
@@ -287,7 +287,7 @@ Partial Class M_NTFS_ConversionSubTranx
         Me.cboNTFSConversion.assemblyName = "TortaLio"
         Me.cboNTFSConversion.BackColor = System.Drawing.Color.Transparent
         Me.cboNTFSConversion.ConnectionString = Nothing
-        Me.cboNTFSConversion.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboNTFSConversion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNTFSConversion.DecimalPoint = 0
         Me.cboNTFSConversion.IncludeField = Nothing
         Me.cboNTFSConversion.IncludeID = False
@@ -296,7 +296,7 @@ Partial Class M_NTFS_ConversionSubTranx
         Me.cboNTFSConversion.MaxLength = Nothing
         Me.cboNTFSConversion.Name = "cboNTFSConversion"
         Me.cboNTFSConversion.OrderBy = Nothing
-        Me.cboNTFSConversion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.cboNTFSConversion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNTFSConversion.ReturnValue = Nothing
         Me.cboNTFSConversion.RowsPerPage = 0
         Me.cboNTFSConversion.SetQuerry = Nothing

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_NTFS_MainCategory
-    Inherits DralaNorBusiness.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -19,18 +19,18 @@ Partial Class M_NTFS_MainCategory
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
    Private Sub InitializeComponent()
-        Me.txtMainCategoryCode = New DrateTix.DralaNor_TextBox()
+        Me.txtMainCategoryCode = New DrateTix.FMerge_TextBox()
         Me.lblMainCategoryCode = New System.Windows.Forms.Label()
         Me.lblMainCategoryLine = New System.Windows.Forms.Label()
         Me.lblMainCategory = New System.Windows.Forms.Label()
         Me.lblDescSign = New System.Windows.Forms.Label()
-        Me.txtDescription = New DrateTix.DralaNor_TextBox()
+        Me.txtDescription = New DrateTix.FMerge_TextBox()
         Me.lblDescription = New System.Windows.Forms.Label()
         Me.lblCodeSign = New System.Windows.Forms.Label()
         Me.lblType = New System.Windows.Forms.Label()
-        Me.cboType = New DrateTix.DralaNor_LookUp()
+        Me.cboType = New DrateTix.FMerge_LookUp()
         Me.chkHideRptColumn = New System.Windows.Forms.CheckBox()
-        Me.txtAlternateText = New DrateTix.DralaNor_TextBox()
+        Me.txtAlternateText = New DrateTix.FMerge_TextBox()
         Me.lblAltenateText = New System.Windows.Forms.Label()
         Me.chkEdit = New System.Windows.Forms.CheckBox()
         Me.tabInfomation.SuspendLayout()
@@ -105,7 +105,7 @@ Partial Class M_NTFS_MainCategory
         'txtMainCategoryCode
         '
         Me.txtMainCategoryCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtMainCategoryCode.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtMainCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtMainCategoryCode.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtMainCategoryCode.Location = New System.Drawing.Point(168, 75)
         Me.txtMainCategoryCode.MaxLength = 8
@@ -159,7 +159,7 @@ Partial Class M_NTFS_MainCategory
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(168, 109)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -206,7 +206,7 @@ Partial Class M_NTFS_MainCategory
         Me.cboType.assemblyName = "TortaLio"
         Me.cboType.BackColor = System.Drawing.Color.Transparent
         Me.cboType.ConnectionString = Nothing
-        Me.cboType.DataType = DrateTix.DralaNor_LookUp.intDataType.StringData
+        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboType.DecimalPoint = 0
         Me.cboType.IncludeField = Nothing
         Me.cboType.IncludeID = False
@@ -215,7 +215,7 @@ Partial Class M_NTFS_MainCategory
         Me.cboType.MaxLength = Nothing
         Me.cboType.Name = "cboType"
         Me.cboType.OrderBy = Nothing
-        Me.cboType.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.SqlQuerry
+        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboType.ReturnValue = Nothing
         Me.cboType.RowsPerPage = 0
         Me.cboType.SetQuerry = Nothing
@@ -236,7 +236,7 @@ Partial Class M_NTFS_MainCategory
         '
         'txtAlternateText
         '
-        Me.txtAlternateText.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtAlternateText.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAlternateText.Location = New System.Drawing.Point(168, 143)
         Me.txtAlternateText.MaxLength = 100
         Me.txtAlternateText.Name = "txtAlternateText"
@@ -279,18 +279,18 @@ Partial Class M_NTFS_MainCategory
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents txtMainCategoryCode As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtMainCategoryCode As DrateTix.FMerge_TextBox
     Friend WithEvents lblMainCategoryCode As System.Windows.Forms.Label
     Friend WithEvents lblMainCategoryLine As System.Windows.Forms.Label
     Friend WithEvents lblMainCategory As System.Windows.Forms.Label
     Friend WithEvents lblDescSign As System.Windows.Forms.Label
-    Friend WithEvents txtDescription As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtDescription As DrateTix.FMerge_TextBox
     Friend WithEvents lblDescription As System.Windows.Forms.Label
     Friend WithEvents lblCodeSign As System.Windows.Forms.Label
-    Friend WithEvents cboType As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboType As DrateTix.FMerge_LookUp
     Friend WithEvents lblType As System.Windows.Forms.Label
     Friend WithEvents chkHideRptColumn As System.Windows.Forms.CheckBox
     Friend WithEvents chkEdit As System.Windows.Forms.CheckBox
     Friend WithEvents lblAltenateText As System.Windows.Forms.Label
-    Friend WithEvents txtAlternateText As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtAlternateText As DrateTix.FMerge_TextBox
 End Class

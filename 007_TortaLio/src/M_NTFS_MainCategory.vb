@@ -2,7 +2,7 @@ Imports DralaNorBusiness
 Imports DrateTix
 
 Public Class M_NTFS_MainCategory
-    Inherits DralaNorBusiness.bsForm
+    Inherits DrateTix.bsForm
 
     ''' <summary>
     ''' Holds the code of the record loaded from the grid. Add, delete and every save-and-new path

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_NTFS_Section
-    Inherits TortaLio.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -21,9 +21,9 @@ Partial Class M_NTFS_Section
     Private Sub InitializeComponent()
         Me.lblCodeSign = New System.Windows.Forms.Label
         Me.lblDescSign = New System.Windows.Forms.Label
-        Me.txtDescription = New DrateTix.DralaNor_TextBox
+        Me.txtDescription = New DrateTix.FMerge_TextBox
         Me.lblDescription = New System.Windows.Forms.Label
-        Me.txtMainCategoryCode = New DrateTix.DralaNor_TextBox
+        Me.txtMainCategoryCode = New DrateTix.FMerge_TextBox
         Me.lblMainCategoryCode = New System.Windows.Forms.Label
         Me.lblMainTranxLine = New System.Windows.Forms.Label
         Me.lblMainTranx = New System.Windows.Forms.Label
@@ -109,7 +109,7 @@ Partial Class M_NTFS_Section
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(156, 108)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -130,7 +130,7 @@ Partial Class M_NTFS_Section
         'txtMainCategoryCode
         '
         Me.txtMainCategoryCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtMainCategoryCode.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtMainCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtMainCategoryCode.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtMainCategoryCode.Location = New System.Drawing.Point(156, 70)
         Me.txtMainCategoryCode.MaxLength = 8
@@ -188,9 +188,9 @@ Partial Class M_NTFS_Section
     End Sub
     Friend WithEvents lblCodeSign As System.Windows.Forms.Label
     Friend WithEvents lblDescSign As System.Windows.Forms.Label
-    Friend WithEvents txtDescription As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtDescription As DrateTix.FMerge_TextBox
     Friend WithEvents lblDescription As System.Windows.Forms.Label
-    Friend WithEvents txtMainCategoryCode As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtMainCategoryCode As DrateTix.FMerge_TextBox
     Friend WithEvents lblMainCategoryCode As System.Windows.Forms.Label
     Friend WithEvents lblMainTranxLine As System.Windows.Forms.Label
     Friend WithEvents lblMainTranx As System.Windows.Forms.Label

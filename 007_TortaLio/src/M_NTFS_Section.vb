@@ -1,7 +1,7 @@
 Imports DralaNorBusiness.clsData
 Imports DralaNorBusiness.clsMNotesSection
 Imports System.Math
-Imports DrateTix.DralaNor_TextBox
+Imports DrateTix.FMerge_TextBox
 
 ''' <summary>
 ''' Maintenance screen for notes sections. sFinNotesSectionCode holds the code of the loaded record

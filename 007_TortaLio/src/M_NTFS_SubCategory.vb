@@ -3,7 +3,7 @@
 ''' one record keyed by sFinSubCategoryCode.
 ''' </summary>
 Public Class M_NTFS_SubCategory
-    Inherits FMergeBusiness.bsForm
+    Inherits DrateTix.bsForm
 
     Dim pclsMNotesSubCategory As New clsMNotesSubCategory
     ''' <summary>

@@ -184,7 +184,7 @@ Partial Class M_NTFS_SubGrExport_Nature
         Me.cboTemplate.assemblyName = "TortaLio"
         Me.cboTemplate.BackColor = System.Drawing.Color.Transparent
         Me.cboTemplate.ConnectionString = Nothing
-        Me.cboTemplate.DataType = DrateTix.FMerge_LookUp.intDataType.SmallString
+        Me.cboTemplate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTemplate.DecimalPoint = 0
         Me.cboTemplate.IncludeField = Nothing
         Me.cboTemplate.IncludeID = False
@@ -248,7 +248,7 @@ Partial Class M_NTFS_SubGrExport_Nature
         'txtNTAJournalRuleCode
         '
         Me.txtNTAJournalRuleCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtNTAJournalRuleCode.DataType = DrateTix.FMerge_TextBox.intDataType.SmallString
+        Me.txtNTAJournalRuleCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtNTAJournalRuleCode.Location = New System.Drawing.Point(197, 113)
         Me.txtNTAJournalRuleCode.MaxLength = 8
         Me.txtNTAJournalRuleCode.Name = "txtNTAJournalRuleCode"
@@ -269,7 +269,7 @@ Partial Class M_NTFS_SubGrExport_Nature
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.SmallString
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(197, 140)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -306,7 +306,7 @@ Partial Class M_NTFS_SubGrExport_Nature
         Me.cboNTFSConversion.assemblyName = "TortaLio"
         Me.cboNTFSConversion.BackColor = System.Drawing.Color.Transparent
         Me.cboNTFSConversion.ConnectionString = Nothing
-        Me.cboNTFSConversion.DataType = DrateTix.FMerge_LookUp.intDataType.SmallString
+        Me.cboNTFSConversion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNTFSConversion.DecimalPoint = 0
         Me.cboNTFSConversion.IncludeField = Nothing
         Me.cboNTFSConversion.IncludeID = False

@@ -29,12 +29,12 @@ Partial Class M_NTFS_TemplatePlan
         Dim DataGridViewCellStyle10 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Me.lblDescriptionSign = New System.Windows.Forms.Label()
         Me.lblTemplatePlanCodeSign = New System.Windows.Forms.Label()
-        Me.dgvSelectTemplate = New DrateTix.DralaNor_DataGridView(Me.components)
+        Me.dgvSelectTemplate = New DrateTix.FMerge_DataGridView(Me.components)
         Me.lblSelectTemplateLine = New System.Windows.Forms.Label()
         Me.lblSelectTemplate = New System.Windows.Forms.Label()
-        Me.txtTemplatePlanCode = New DrateTix.DralaNor_TextBox()
+        Me.txtTemplatePlanCode = New DrateTix.FMerge_TextBox()
         Me.lblTemplatePlanCode = New System.Windows.Forms.Label()
-        Me.txtDescription = New DrateTix.DralaNor_TextBox()
+        Me.txtDescription = New DrateTix.FMerge_TextBox()
         Me.lblDescription = New System.Windows.Forms.Label()
         Me.lblBusinessLine = New System.Windows.Forms.Label()
         Me.lblBusiness = New System.Windows.Forms.Label()
@@ -200,7 +200,7 @@ Partial Class M_NTFS_TemplatePlan
         'txtTemplatePlanCode
         '
         Me.txtTemplatePlanCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtTemplatePlanCode.DataType = DrateTix.DralaNor_TextBox.intDataType.sText
+        Me.txtTemplatePlanCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTemplatePlanCode.Location = New System.Drawing.Point(185, 61)
         Me.txtTemplatePlanCode.MaxLength = 8
         Me.txtTemplatePlanCode.Name = "txtTemplatePlanCode"
@@ -221,7 +221,7 @@ Partial Class M_NTFS_TemplatePlan
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.DralaNor_TextBox.intDataType.sText
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(185, 95)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -301,12 +301,12 @@ Partial Class M_NTFS_TemplatePlan
     End Sub
     Friend WithEvents lblDescriptionSign As System.Windows.Forms.Label
     Friend WithEvents lblTemplatePlanCodeSign As System.Windows.Forms.Label
-    Friend WithEvents dgvSelectTemplate As DrateTix.DralaNor_DataGridView
+    Friend WithEvents dgvSelectTemplate As DrateTix.FMerge_DataGridView
     Friend WithEvents lblSelectTemplateLine As System.Windows.Forms.Label
     Friend WithEvents lblSelectTemplate As System.Windows.Forms.Label
-    Friend WithEvents txtTemplatePlanCode As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtTemplatePlanCode As DrateTix.FMerge_TextBox
     Friend WithEvents lblTemplatePlanCode As System.Windows.Forms.Label
-    Friend WithEvents txtDescription As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtDescription As DrateTix.FMerge_TextBox
     Friend WithEvents lblDescription As System.Windows.Forms.Label
     Friend WithEvents lblBusinessLine As System.Windows.Forms.Label
     Friend WithEvents lblBusiness As System.Windows.Forms.Label

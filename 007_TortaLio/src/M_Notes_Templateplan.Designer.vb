@@ -200,7 +200,7 @@ Partial Class M_Notes_TemplatePlan
         'txtTemplatePlanCode
         '
         Me.txtTemplatePlanCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtTemplatePlanCode.DataType = DrateTix.FMerge_TextBox.intDataType.nvarchar
+        Me.txtTemplatePlanCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTemplatePlanCode.Location = New System.Drawing.Point(185, 61)
         Me.txtTemplatePlanCode.MaxLength = 8
         Me.txtTemplatePlanCode.Name = "txtTemplatePlanCode"
@@ -221,7 +221,7 @@ Partial Class M_Notes_TemplatePlan
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.nvarchar
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(185, 95)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

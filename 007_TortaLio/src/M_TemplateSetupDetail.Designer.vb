@@ -136,7 +136,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboNature.assemblyName = Nothing
         Me.cboNature.BackColor = System.Drawing.Color.Transparent
         Me.cboNature.ConnectionString = Nothing
-        Me.cboNature.DataType = DrateTix.FMerge_LookUp.intDataType.DTstring
+        Me.cboNature.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNature.DecimalPoint = 0
         Me.cboNature.IncludeField = Nothing
         Me.cboNature.IncludeID = False
@@ -145,7 +145,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboNature.MaxLength = Nothing
         Me.cboNature.Name = "cboNature"
         Me.cboNature.OrderBy = Nothing
-        Me.cboNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNature.ReturnValue = Nothing
         Me.cboNature.RowsPerPage = 0
         Me.cboNature.SetQuerry = Nothing
@@ -172,7 +172,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboValuesSetting.assemblyName = Nothing
         Me.cboValuesSetting.BackColor = System.Drawing.Color.Transparent
         Me.cboValuesSetting.ConnectionString = Nothing
-        Me.cboValuesSetting.DataType = DrateTix.FMerge_LookUp.intDataType.DTstring
+        Me.cboValuesSetting.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboValuesSetting.DecimalPoint = 0
         Me.cboValuesSetting.IncludeField = Nothing
         Me.cboValuesSetting.IncludeID = False
@@ -181,7 +181,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboValuesSetting.MaxLength = Nothing
         Me.cboValuesSetting.Name = "cboValuesSetting"
         Me.cboValuesSetting.OrderBy = Nothing
-        Me.cboValuesSetting.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboValuesSetting.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboValuesSetting.ReturnValue = Nothing
         Me.cboValuesSetting.RowsPerPage = 0
         Me.cboValuesSetting.SetQuerry = Nothing
@@ -208,7 +208,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboForwardOption.assemblyName = Nothing
         Me.cboForwardOption.BackColor = System.Drawing.Color.Transparent
         Me.cboForwardOption.ConnectionString = Nothing
-        Me.cboForwardOption.DataType = DrateTix.FMerge_LookUp.intDataType.DTstring
+        Me.cboForwardOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboForwardOption.DecimalPoint = 0
         Me.cboForwardOption.IncludeField = Nothing
         Me.cboForwardOption.IncludeID = False
@@ -217,7 +217,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboForwardOption.MaxLength = Nothing
         Me.cboForwardOption.Name = "cboForwardOption"
         Me.cboForwardOption.OrderBy = Nothing
-        Me.cboForwardOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboForwardOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboForwardOption.ReturnValue = Nothing
         Me.cboForwardOption.RowsPerPage = 0
         Me.cboForwardOption.SetQuerry = Nothing
@@ -261,7 +261,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboCFTransferNature.assemblyName = Nothing
         Me.cboCFTransferNature.BackColor = System.Drawing.Color.Transparent
         Me.cboCFTransferNature.ConnectionString = Nothing
-        Me.cboCFTransferNature.DataType = DrateTix.FMerge_LookUp.intDataType.DTstring
+        Me.cboCFTransferNature.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFTransferNature.DecimalPoint = 0
         Me.cboCFTransferNature.IncludeField = Nothing
         Me.cboCFTransferNature.IncludeID = False
@@ -270,7 +270,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboCFTransferNature.MaxLength = Nothing
         Me.cboCFTransferNature.Name = "cboCFTransferNature"
         Me.cboCFTransferNature.OrderBy = Nothing
-        Me.cboCFTransferNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboCFTransferNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFTransferNature.ReturnValue = Nothing
         Me.cboCFTransferNature.RowsPerPage = 0
         Me.cboCFTransferNature.SetQuerry = Nothing
@@ -296,7 +296,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboCFTransferSubCat.assemblyName = Nothing
         Me.cboCFTransferSubCat.BackColor = System.Drawing.Color.Transparent
         Me.cboCFTransferSubCat.ConnectionString = Nothing
-        Me.cboCFTransferSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.DTstring
+        Me.cboCFTransferSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFTransferSubCat.DecimalPoint = 0
         Me.cboCFTransferSubCat.IncludeField = Nothing
         Me.cboCFTransferSubCat.IncludeID = False
@@ -305,7 +305,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboCFTransferSubCat.MaxLength = Nothing
         Me.cboCFTransferSubCat.Name = "cboCFTransferSubCat"
         Me.cboCFTransferSubCat.OrderBy = Nothing
-        Me.cboCFTransferSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboCFTransferSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFTransferSubCat.ReturnValue = Nothing
         Me.cboCFTransferSubCat.RowsPerPage = 0
         Me.cboCFTransferSubCat.SetQuerry = Nothing
@@ -346,7 +346,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboCFNature.assemblyName = Nothing
         Me.cboCFNature.BackColor = System.Drawing.Color.Transparent
         Me.cboCFNature.ConnectionString = Nothing
-        Me.cboCFNature.DataType = DrateTix.FMerge_LookUp.intDataType.DTstring
+        Me.cboCFNature.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFNature.DecimalPoint = 0
         Me.cboCFNature.IncludeField = Nothing
         Me.cboCFNature.IncludeID = False
@@ -355,7 +355,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboCFNature.MaxLength = Nothing
         Me.cboCFNature.Name = "cboCFNature"
         Me.cboCFNature.OrderBy = Nothing
-        Me.cboCFNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboCFNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFNature.ReturnValue = Nothing
         Me.cboCFNature.RowsPerPage = 0
         Me.cboCFNature.SetQuerry = Nothing
@@ -381,7 +381,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboTransactionHeader.assemblyName = "ObreRix"
         Me.cboTransactionHeader.BackColor = System.Drawing.Color.Transparent
         Me.cboTransactionHeader.ConnectionString = Nothing
-        Me.cboTransactionHeader.DataType = DrateTix.FMerge_LookUp.intDataType.DTstring
+        Me.cboTransactionHeader.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTransactionHeader.DecimalPoint = 0
         Me.cboTransactionHeader.IncludeField = Nothing
         Me.cboTransactionHeader.IncludeID = False
@@ -390,7 +390,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboTransactionHeader.MaxLength = Nothing
         Me.cboTransactionHeader.Name = "cboTransactionHeader"
         Me.cboTransactionHeader.OrderBy = Nothing
-        Me.cboTransactionHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboTransactionHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTransactionHeader.ReturnValue = Nothing
         Me.cboTransactionHeader.RowsPerPage = 0
         Me.cboTransactionHeader.SetQuerry = Nothing
@@ -416,7 +416,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboHeader.assemblyName = Nothing
         Me.cboHeader.BackColor = System.Drawing.Color.Transparent
         Me.cboHeader.ConnectionString = Nothing
-        Me.cboHeader.DataType = DrateTix.FMerge_LookUp.intDataType.DTstring
+        Me.cboHeader.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboHeader.DecimalPoint = 0
         Me.cboHeader.IncludeField = Nothing
         Me.cboHeader.IncludeID = False
@@ -425,7 +425,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboHeader.MaxLength = Nothing
         Me.cboHeader.Name = "cboHeader"
         Me.cboHeader.OrderBy = Nothing
-        Me.cboHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboHeader.ReturnValue = Nothing
         Me.cboHeader.RowsPerPage = 0
         Me.cboHeader.SetQuerry = Nothing
@@ -510,7 +510,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboFormulaOption.assemblyName = Nothing
         Me.cboFormulaOption.BackColor = System.Drawing.Color.Transparent
         Me.cboFormulaOption.ConnectionString = Nothing
-        Me.cboFormulaOption.DataType = DrateTix.FMerge_LookUp.intDataType.DTstring
+        Me.cboFormulaOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFormulaOption.DecimalPoint = 0
         Me.cboFormulaOption.IncludeField = Nothing
         Me.cboFormulaOption.IncludeID = False
@@ -519,7 +519,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboFormulaOption.MaxLength = Nothing
         Me.cboFormulaOption.Name = "cboFormulaOption"
         Me.cboFormulaOption.OrderBy = Nothing
-        Me.cboFormulaOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboFormulaOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFormulaOption.ReturnValue = Nothing
         Me.cboFormulaOption.RowsPerPage = 0
         Me.cboFormulaOption.SetQuerry = Nothing
@@ -591,7 +591,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboType.assemblyName = Nothing
         Me.cboType.BackColor = System.Drawing.Color.Transparent
         Me.cboType.ConnectionString = Nothing
-        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.DTstring
+        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboType.DecimalPoint = 0
         Me.cboType.IncludeField = Nothing
         Me.cboType.IncludeID = False
@@ -600,7 +600,7 @@ Partial Class M_TemplateSetupDetail
         Me.cboType.MaxLength = Nothing
         Me.cboType.Name = "cboType"
         Me.cboType.OrderBy = Nothing
-        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboType.ReturnValue = Nothing
         Me.cboType.RowsPerPage = 0
         Me.cboType.SetQuerry = Nothing

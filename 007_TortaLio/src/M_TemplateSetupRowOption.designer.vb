@@ -60,7 +60,7 @@ Partial Class M_TemplateSetupRowOption
         Me.cboRateOption.assemblyName = Nothing
         Me.cboRateOption.BackColor = System.Drawing.Color.Transparent
         Me.cboRateOption.ConnectionString = Nothing
-        Me.cboRateOption.DataType = DrateTix.FMerge_LookUp.intDataType.strDataType
+        Me.cboRateOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRateOption.DecimalPoint = 0
         Me.cboRateOption.IncludeField = Nothing
         Me.cboRateOption.IncludeID = False
@@ -69,7 +69,7 @@ Partial Class M_TemplateSetupRowOption
         Me.cboRateOption.MaxLength = Nothing
         Me.cboRateOption.Name = "cboRateOption"
         Me.cboRateOption.OrderBy = Nothing
-        Me.cboRateOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Acc_FieldType
+        Me.cboRateOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRateOption.ReturnValue = Nothing
         Me.cboRateOption.RowsPerPage = 0
         Me.cboRateOption.SetQuerry = Nothing
@@ -86,7 +86,7 @@ Partial Class M_TemplateSetupRowOption
         Me.cboRowStyle.assemblyName = Nothing
         Me.cboRowStyle.BackColor = System.Drawing.Color.Transparent
         Me.cboRowStyle.ConnectionString = Nothing
-        Me.cboRowStyle.DataType = DrateTix.FMerge_LookUp.intDataType.strDataType
+        Me.cboRowStyle.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRowStyle.DecimalPoint = 0
         Me.cboRowStyle.IncludeField = Nothing
         Me.cboRowStyle.IncludeID = False
@@ -95,7 +95,7 @@ Partial Class M_TemplateSetupRowOption
         Me.cboRowStyle.MaxLength = Nothing
         Me.cboRowStyle.Name = "cboRowStyle"
         Me.cboRowStyle.OrderBy = Nothing
-        Me.cboRowStyle.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Acc_FieldType
+        Me.cboRowStyle.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRowStyle.ReturnValue = Nothing
         Me.cboRowStyle.RowsPerPage = 0
         Me.cboRowStyle.SetQuerry = Nothing
@@ -112,7 +112,7 @@ Partial Class M_TemplateSetupRowOption
         Me.cboFontStyle.assemblyName = Nothing
         Me.cboFontStyle.BackColor = System.Drawing.Color.Transparent
         Me.cboFontStyle.ConnectionString = Nothing
-        Me.cboFontStyle.DataType = DrateTix.FMerge_LookUp.intDataType.strDataType
+        Me.cboFontStyle.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFontStyle.DecimalPoint = 0
         Me.cboFontStyle.IncludeField = Nothing
         Me.cboFontStyle.IncludeID = False
@@ -121,7 +121,7 @@ Partial Class M_TemplateSetupRowOption
         Me.cboFontStyle.MaxLength = Nothing
         Me.cboFontStyle.Name = "cboFontStyle"
         Me.cboFontStyle.OrderBy = Nothing
-        Me.cboFontStyle.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Acc_FieldType
+        Me.cboFontStyle.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFontStyle.ReturnValue = Nothing
         Me.cboFontStyle.RowsPerPage = 0
         Me.cboFontStyle.SetQuerry = Nothing
@@ -203,7 +203,7 @@ Partial Class M_TemplateSetupRowOption
         Me.cboVisibleOption.assemblyName = Nothing
         Me.cboVisibleOption.BackColor = System.Drawing.Color.Transparent
         Me.cboVisibleOption.ConnectionString = Nothing
-        Me.cboVisibleOption.DataType = DrateTix.FMerge_LookUp.intDataType.strDataType
+        Me.cboVisibleOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboVisibleOption.DecimalPoint = 0
         Me.cboVisibleOption.IncludeField = Nothing
         Me.cboVisibleOption.IncludeID = False
@@ -212,7 +212,7 @@ Partial Class M_TemplateSetupRowOption
         Me.cboVisibleOption.MaxLength = Nothing
         Me.cboVisibleOption.Name = "cboVisibleOption"
         Me.cboVisibleOption.OrderBy = Nothing
-        Me.cboVisibleOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Acc_FieldType
+        Me.cboVisibleOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboVisibleOption.ReturnValue = Nothing
         Me.cboVisibleOption.RowsPerPage = 0
         Me.cboVisibleOption.SetQuerry = Nothing

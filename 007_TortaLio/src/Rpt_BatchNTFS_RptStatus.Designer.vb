@@ -23,31 +23,31 @@ Partial Class Rpt_BatchNTFS_RptStatus
         Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Me.tabInfomation = New System.Windows.Forms.TabControl()
         Me.tabpSummary = New System.Windows.Forms.TabPage()
-        Me.dgvSummary = New DrateTix.DralaNor_DataGridView_Ext()
+        Me.dgvSummary = New DrateTix.FMerge_DataGridView_Ext()
         Me.tabpDetails = New System.Windows.Forms.TabPage()
         Me.BlendPanel1 = New VbPowerPack.BlendPanel()
         Me.ProgressBarRpt = New System.Windows.Forms.ProgressBar()
-        Me.dgvDetails = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
-        Me.cboGroup = New DrateTix.DralaNor_LookUp()
+        Me.dgvDetails = New DrateTix.FMerge_DataGridViewEntry(Me.components)
+        Me.cboGroup = New DrateTix.FMerge_LookUp()
         Me.Label2 = New System.Windows.Forms.Label()
-        Me.cboEntity = New DrateTix.DralaNor_LookUp()
+        Me.cboEntity = New DrateTix.FMerge_LookUp()
         Me.lblCompany = New System.Windows.Forms.Label()
         Me.pnlHeaderInfo = New System.Windows.Forms.Panel()
-        Me.txtFileName = New DrateTix.DralaNor_TextBox()
+        Me.txtFileName = New DrateTix.FMerge_TextBox()
         Me.chkDefaultName = New System.Windows.Forms.CheckBox()
         Me.lblFileName = New System.Windows.Forms.Label()
         Me.chkShowAll = New System.Windows.Forms.CheckBox()
         Me.ChkAll = New System.Windows.Forms.CheckBox()
         Me.lblPeriod = New System.Windows.Forms.Label()
-        Me.cboPeriod = New DrateTix.DralaNor_LookUp()
+        Me.cboPeriod = New DrateTix.FMerge_LookUp()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.lblDetailLine = New System.Windows.Forms.Label()
         Me.btnBrowse = New System.Windows.Forms.Button()
-        Me.txtImportLocation = New DrateTix.DralaNor_TextBox()
+        Me.txtImportLocation = New DrateTix.FMerge_TextBox()
         Me.lblLocation = New System.Windows.Forms.Label()
         Me.lblBatch = New System.Windows.Forms.Label()
-        Me.cboBatch = New DrateTix.DralaNor_LookUp()
-        Me.tlbBsForm = New DrateTix.DralaNor_Toolbar()
+        Me.cboBatch = New DrateTix.FMerge_LookUp()
+        Me.tlbBsForm = New DrateTix.FMerge_Toolbar()
         Me.chkAllowReimport = New System.Windows.Forms.CheckBox()
         Me.tabInfomation.SuspendLayout()
         Me.tabpSummary.SuspendLayout()
@@ -162,7 +162,7 @@ Partial Class Rpt_BatchNTFS_RptStatus
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.DralaNor_LookUp.intDataType.S
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -171,7 +171,7 @@ Partial Class Rpt_BatchNTFS_RptStatus
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Normal
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -198,7 +198,7 @@ Partial Class Rpt_BatchNTFS_RptStatus
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.DralaNor_LookUp.intDataType.S
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -207,7 +207,7 @@ Partial Class Rpt_BatchNTFS_RptStatus
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Normal
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -252,7 +252,7 @@ Partial Class Rpt_BatchNTFS_RptStatus
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.DralaNor_TextBox.intDataType.Normal
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(135, 59)
         Me.txtFileName.Name = "txtFileName"
         Me.txtFileName.Size = New System.Drawing.Size(326, 20)
@@ -322,7 +322,7 @@ Partial Class Rpt_BatchNTFS_RptStatus
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.S
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -331,7 +331,7 @@ Partial Class Rpt_BatchNTFS_RptStatus
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Details
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -374,7 +374,7 @@ Partial Class Rpt_BatchNTFS_RptStatus
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.DralaNor_TextBox.intDataType.Normal
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Location = New System.Drawing.Point(135, 34)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True
@@ -409,7 +409,7 @@ Partial Class Rpt_BatchNTFS_RptStatus
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.DralaNor_LookUp.intDataType.S
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -418,7 +418,7 @@ Partial Class Rpt_BatchNTFS_RptStatus
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Normal
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -495,29 +495,29 @@ Partial Class Rpt_BatchNTFS_RptStatus
     End Sub
     Public WithEvents tabInfomation As System.Windows.Forms.TabControl
     Public WithEvents tabpSummary As System.Windows.Forms.TabPage
-    Public WithEvents dgvSummary As DrateTix.DralaNor_DataGridView_Ext
+    Public WithEvents dgvSummary As DrateTix.FMerge_DataGridView_Ext
     Public WithEvents tabpDetails As System.Windows.Forms.TabPage
     Friend WithEvents BlendPanel1 As VbPowerPack.BlendPanel
-    Public WithEvents tlbBsForm As DrateTix.DralaNor_Toolbar
+    Public WithEvents tlbBsForm As DrateTix.FMerge_Toolbar
     Friend WithEvents pnlHeaderInfo As System.Windows.Forms.Panel
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents lblDetailLine As System.Windows.Forms.Label
     Friend WithEvents btnBrowse As System.Windows.Forms.Button
-    Friend WithEvents txtImportLocation As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtImportLocation As DrateTix.FMerge_TextBox
     Friend WithEvents lblLocation As System.Windows.Forms.Label
     Friend WithEvents lblBatch As System.Windows.Forms.Label
-    Friend WithEvents cboBatch As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboBatch As DrateTix.FMerge_LookUp
     Friend WithEvents chkShowAll As System.Windows.Forms.CheckBox
     Friend WithEvents lblPeriod As System.Windows.Forms.Label
-    Friend WithEvents cboPeriod As DrateTix.DralaNor_LookUp
-    Friend WithEvents dgvDetails As DrateTix.DralaNor_DataGridViewEntry
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents dgvDetails As DrateTix.FMerge_DataGridViewEntry
     Friend WithEvents ChkAll As System.Windows.Forms.CheckBox
-    Friend WithEvents cboGroup As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents cboEntity As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
     Friend WithEvents lblCompany As System.Windows.Forms.Label
     Friend WithEvents ProgressBarRpt As System.Windows.Forms.ProgressBar
-    Friend WithEvents txtFileName As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtFileName As DrateTix.FMerge_TextBox
     Friend WithEvents chkDefaultName As System.Windows.Forms.CheckBox
     Friend WithEvents lblFileName As System.Windows.Forms.Label
     Friend WithEvents chkAllowReimport As System.Windows.Forms.CheckBox

@@ -24,29 +24,29 @@ Partial Class Rpt_NotesReportV2
     Me.chkShowHideCol = New System.Windows.Forms.CheckBox
     Me.chkTranxAlternateText = New System.Windows.Forms.CheckBox
     Me.chkCategoryAlternateText = New System.Windows.Forms.CheckBox
-    Me.cboTransaction = New DrateTix.DralaNor_LookUp
+    Me.cboTransaction = New DrateTix.FMerge_LookUp
     Me.lblTransaction = New System.Windows.Forms.Label
-    Me.cboView = New DrateTix.DralaNor_LookUp
+    Me.cboView = New DrateTix.FMerge_LookUp
     Me.lblView = New System.Windows.Forms.Label
-    Me.cboCategory = New DrateTix.DralaNor_LookUp
+    Me.cboCategory = New DrateTix.FMerge_LookUp
     Me.lblLevel = New System.Windows.Forms.Label
     Me.chkShowHiddenDesc = New System.Windows.Forms.CheckBox
     Me.chkShowHiddenRow = New System.Windows.Forms.CheckBox
-    Me.chkSaveUponClosing = New DralaNorControl.DralaNor_CheckBoxThm
+    Me.chkSaveUponClosing = New DralaNorControl.FMerge_CheckBoxThm
     Me.chkSelectAll = New System.Windows.Forms.CheckBox
     Me.lblFilterOptionLine = New System.Windows.Forms.Label
     Me.lblFormatTypeLine = New System.Windows.Forms.Label
-    Me.dgReportList = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+    Me.dgReportList = New DrateTix.FMerge_DataGridViewEntry(Me.components)
     Me.lblFormatType = New System.Windows.Forms.Label
-    Me.cboEntity = New DrateTix.DralaNor_LookUp
-    Me.cboGroup = New DrateTix.DralaNor_LookUp
+    Me.cboEntity = New DrateTix.FMerge_LookUp
+    Me.cboGroup = New DrateTix.FMerge_LookUp
     Me.lblGroup = New System.Windows.Forms.Label
     Me.chkRemoveZero = New System.Windows.Forms.CheckBox
     Me.lblEntity = New System.Windows.Forms.Label
-    Me.cboFromPeriod = New DrateTix.DralaNor_LookUp
+    Me.cboFromPeriod = New DrateTix.FMerge_LookUp
     Me.lblFromPeriod = New System.Windows.Forms.Label
     Me.lblSelectPeriod = New System.Windows.Forms.Label
-    Me.tlbBsForm = New DrateTix.DralaNor_Toolbar
+    Me.tlbBsForm = New DrateTix.FMerge_Toolbar
     Me.lblReportTypeLine = New System.Windows.Forms.Label
     Me.rdYearToQuarter = New System.Windows.Forms.RadioButton
     Me.rdYearToPeriod = New System.Windows.Forms.RadioButton
@@ -140,7 +140,7 @@ Partial Class Rpt_NotesReportV2
     Me.cboTransaction.assemblyName = Nothing
     Me.cboTransaction.BackColor = System.Drawing.Color.Transparent
     Me.cboTransaction.ConnectionString = Nothing
-    Me.cboTransaction.DataType = DrateTix.DralaNor_LookUp.intDataType.DralaNor_Numeric
+    Me.cboTransaction.DataType = DrateTix.FMerge_LookUp.intDataType.String
     Me.cboTransaction.DecimalPoint = 0
     Me.cboTransaction.IncludeField = Nothing
     Me.cboTransaction.IncludeID = False
@@ -149,7 +149,7 @@ Partial Class Rpt_NotesReportV2
     Me.cboTransaction.MaxLength = Nothing
     Me.cboTransaction.Name = "cboTransaction"
     Me.cboTransaction.OrderBy = Nothing
-    Me.cboTransaction.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Specific_Case
+    Me.cboTransaction.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
     Me.cboTransaction.ReturnValue = Nothing
     Me.cboTransaction.RowsPerPage = 0
     Me.cboTransaction.SetQuerry = Nothing
@@ -177,7 +177,7 @@ Partial Class Rpt_NotesReportV2
     Me.cboView.assemblyName = Nothing
     Me.cboView.BackColor = System.Drawing.Color.Transparent
     Me.cboView.ConnectionString = Nothing
-    Me.cboView.DataType = DrateTix.DralaNor_LookUp.intDataType.DralaNor_Numeric
+    Me.cboView.DataType = DrateTix.FMerge_LookUp.intDataType.String
     Me.cboView.DecimalPoint = 0
     Me.cboView.IncludeField = Nothing
     Me.cboView.IncludeID = False
@@ -186,7 +186,7 @@ Partial Class Rpt_NotesReportV2
     Me.cboView.MaxLength = Nothing
     Me.cboView.Name = "cboView"
     Me.cboView.OrderBy = Nothing
-    Me.cboView.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Specific_Case
+    Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
     Me.cboView.ReturnValue = Nothing
     Me.cboView.RowsPerPage = 0
     Me.cboView.SetQuerry = Nothing
@@ -214,7 +214,7 @@ Partial Class Rpt_NotesReportV2
     Me.cboCategory.assemblyName = Nothing
     Me.cboCategory.BackColor = System.Drawing.Color.Transparent
     Me.cboCategory.ConnectionString = Nothing
-    Me.cboCategory.DataType = DrateTix.DralaNor_LookUp.intDataType.DralaNor_Numeric
+    Me.cboCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
     Me.cboCategory.DecimalPoint = 0
     Me.cboCategory.IncludeField = Nothing
     Me.cboCategory.IncludeID = False
@@ -223,7 +223,7 @@ Partial Class Rpt_NotesReportV2
     Me.cboCategory.MaxLength = Nothing
     Me.cboCategory.Name = "cboCategory"
     Me.cboCategory.OrderBy = Nothing
-    Me.cboCategory.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Specific_Case
+    Me.cboCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
     Me.cboCategory.ReturnValue = Nothing
     Me.cboCategory.RowsPerPage = 0
     Me.cboCategory.SetQuerry = Nothing
@@ -271,7 +271,7 @@ Partial Class Rpt_NotesReportV2
     '
     Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
     Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
-    Me.chkSaveUponClosing.CheckAlign = DralaNorControl.DralaNor_CheckBoxThm.Align.MiddleLeft
+    Me.chkSaveUponClosing.CheckAlign = DralaNorControl.FMerge_CheckBoxThm.Align.MiddleLeft
     Me.chkSaveUponClosing.Checked = False
     Me.chkSaveUponClosing.GradientMode = DralaNorControl.LinearGradientMode.Horizontal
     Me.chkSaveUponClosing.LabelText = "[Check Box Description]"
@@ -359,7 +359,7 @@ Partial Class Rpt_NotesReportV2
     Me.cboEntity.assemblyName = Nothing
     Me.cboEntity.BackColor = System.Drawing.Color.Transparent
     Me.cboEntity.ConnectionString = Nothing
-    Me.cboEntity.DataType = DrateTix.DralaNor_LookUp.intDataType.DralaNor_Numeric
+    Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
     Me.cboEntity.DecimalPoint = 0
     Me.cboEntity.IncludeField = Nothing
     Me.cboEntity.IncludeID = False
@@ -368,7 +368,7 @@ Partial Class Rpt_NotesReportV2
     Me.cboEntity.MaxLength = Nothing
     Me.cboEntity.Name = "cboEntity"
     Me.cboEntity.OrderBy = Nothing
-    Me.cboEntity.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Specific_Case
+    Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
     Me.cboEntity.ReturnValue = Nothing
     Me.cboEntity.RowsPerPage = 0
     Me.cboEntity.SetQuerry = Nothing
@@ -385,7 +385,7 @@ Partial Class Rpt_NotesReportV2
     Me.cboGroup.assemblyName = Nothing
     Me.cboGroup.BackColor = System.Drawing.Color.Transparent
     Me.cboGroup.ConnectionString = Nothing
-    Me.cboGroup.DataType = DrateTix.DralaNor_LookUp.intDataType.DralaNor_Numeric
+    Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
     Me.cboGroup.DecimalPoint = 0
     Me.cboGroup.IncludeField = Nothing
     Me.cboGroup.IncludeID = False
@@ -394,7 +394,7 @@ Partial Class Rpt_NotesReportV2
     Me.cboGroup.MaxLength = Nothing
     Me.cboGroup.Name = "cboGroup"
     Me.cboGroup.OrderBy = Nothing
-    Me.cboGroup.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Specific_Case
+    Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
     Me.cboGroup.ReturnValue = Nothing
     Me.cboGroup.RowsPerPage = 0
     Me.cboGroup.SetQuerry = Nothing
@@ -447,7 +447,7 @@ Partial Class Rpt_NotesReportV2
     Me.cboFromPeriod.assemblyName = Nothing
     Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
     Me.cboFromPeriod.ConnectionString = Nothing
-    Me.cboFromPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.DralaNor_Numeric
+    Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
     Me.cboFromPeriod.DecimalPoint = 0
     Me.cboFromPeriod.IncludeField = Nothing
     Me.cboFromPeriod.IncludeID = False
@@ -456,7 +456,7 @@ Partial Class Rpt_NotesReportV2
     Me.cboFromPeriod.MaxLength = Nothing
     Me.cboFromPeriod.Name = "cboFromPeriod"
     Me.cboFromPeriod.OrderBy = Nothing
-    Me.cboFromPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.LookupTable
+    Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
     Me.cboFromPeriod.ReturnValue = Nothing
     Me.cboFromPeriod.RowsPerPage = 0
     Me.cboFromPeriod.SetQuerry = Nothing
@@ -599,28 +599,28 @@ Partial Class Rpt_NotesReportV2
   End Sub
   Public WithEvents bpnlBsForm As VbPowerPack.BlendPanel
 
-  Public WithEvents tlbBsForm As DrateTix.DralaNor_Toolbar
+  Public WithEvents tlbBsForm As DrateTix.FMerge_Toolbar
   Friend WithEvents lblFilterOptionLine As System.Windows.Forms.Label
   Friend WithEvents lblFormatTypeLine As System.Windows.Forms.Label
-  Friend WithEvents dgReportList As DrateTix.DralaNor_DataGridViewEntry
+  Friend WithEvents dgReportList As DrateTix.FMerge_DataGridViewEntry
   Friend WithEvents lblFormatType As System.Windows.Forms.Label
-  Friend WithEvents cboEntity As DrateTix.DralaNor_LookUp
-  Friend WithEvents cboGroup As DrateTix.DralaNor_LookUp
+  Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+  Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
   Friend WithEvents lblGroup As System.Windows.Forms.Label
   Friend WithEvents chkRemoveZero As System.Windows.Forms.CheckBox
   Friend WithEvents lblEntity As System.Windows.Forms.Label
-  Friend WithEvents cboFromPeriod As DrateTix.DralaNor_LookUp
+  Friend WithEvents cboFromPeriod As DrateTix.FMerge_LookUp
   Friend WithEvents lblFromPeriod As System.Windows.Forms.Label
   Friend WithEvents lblSelectPeriod As System.Windows.Forms.Label
   Friend WithEvents chkSelectAll As System.Windows.Forms.CheckBox
-  Public WithEvents chkSaveUponClosing As DralaNorControl.DralaNor_CheckBoxThm
+  Public WithEvents chkSaveUponClosing As DralaNorControl.FMerge_CheckBoxThm
   Friend WithEvents chkShowHiddenDesc As System.Windows.Forms.CheckBox
   Friend WithEvents chkShowHiddenRow As System.Windows.Forms.CheckBox
-  Friend WithEvents cboView As DrateTix.DralaNor_LookUp
+  Friend WithEvents cboView As DrateTix.FMerge_LookUp
   Friend WithEvents lblView As System.Windows.Forms.Label
-  Friend WithEvents cboCategory As DrateTix.DralaNor_LookUp
+  Friend WithEvents cboCategory As DrateTix.FMerge_LookUp
   Friend WithEvents lblLevel As System.Windows.Forms.Label
-  Friend WithEvents cboTransaction As DrateTix.DralaNor_LookUp
+  Friend WithEvents cboTransaction As DrateTix.FMerge_LookUp
   Friend WithEvents lblTransaction As System.Windows.Forms.Label
   Friend WithEvents chkShowHideCol As System.Windows.Forms.CheckBox
   Friend WithEvents chkTranxAlternateText As System.Windows.Forms.CheckBox

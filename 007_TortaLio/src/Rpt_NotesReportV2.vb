@@ -144,11 +144,11 @@ Public Class Rpt_NotesReportV2
   End Sub
 
   Private Sub cboLookUp_DataCompleteBinding(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboTransaction.DataCompleteBinding, cboCategory.DataCompleteBinding, cboView.DataCompleteBinding
-    Dim appLookUpDGV As DrateTix.DralaNor_LookUpDGV
+    Dim appLookUpDGV As DrateTix.FMerge_LookUpDGV
 
     ' The cast expects the lookup grid form as sender. One handler serves all three parameter
     ' lookups, so each must return these column names.
-    appLookUpDGV = CType(sender, DrateTix.DralaNor_LookUpDGV)
+    appLookUpDGV = CType(sender, DrateTix.FMerge_LookUpDGV)
 
     With appLookUpDGV.dgvLookUp
       .Columns("ParameterType").Visible = False

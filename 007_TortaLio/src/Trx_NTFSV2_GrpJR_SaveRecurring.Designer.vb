@@ -55,7 +55,7 @@ Partial Class Trx_NTFSV2_GrpJR_SaveRecurring
         '
         'txtDescription
         '
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(147, 96)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -75,7 +75,7 @@ Partial Class Trx_NTFSV2_GrpJR_SaveRecurring
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(147, 56)
         Me.txtCode.MaxLength = 20
         Me.txtCode.Name = "txtCode"

@@ -23,21 +23,21 @@ Partial Class Trx_NTFSV2_SubGroup_Export
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.btnBrowse = New System.Windows.Forms.Button
-        Me.txtDefaultLoc = New DrateTix.DralaNor_TextBox
+        Me.txtDefaultLoc = New DrateTix.FMerge_TextBox
         Me.lblLocation = New System.Windows.Forms.Label
         Me.chkDefaultName = New System.Windows.Forms.CheckBox
         Me.lblFileName = New System.Windows.Forms.Label
-        Me.txtFileName = New DrateTix.DralaNor_TextBox
+        Me.txtFileName = New DrateTix.FMerge_TextBox
         Me.lblPeriod = New System.Windows.Forms.Label
-        Me.cboPeriod = New DrateTix.DralaNor_LookUp
-        Me.cboGroup = New DrateTix.DralaNor_LookUp
+        Me.cboPeriod = New DrateTix.FMerge_LookUp
+        Me.cboGroup = New DrateTix.FMerge_LookUp
         Me.lblGroup = New System.Windows.Forms.Label
         Me.chkTemplatePlan = New System.Windows.Forms.CheckBox
         Me.chkAllTemplate = New System.Windows.Forms.CheckBox
         Me.lblTemplate = New System.Windows.Forms.Label
-        Me.cboTemplate = New DrateTix.DralaNor_LookUp
+        Me.cboTemplate = New DrateTix.FMerge_LookUp
         Me.lblConversionRule = New System.Windows.Forms.Label
-        Me.cboConversionRule = New DrateTix.DralaNor_LookUp
+        Me.cboConversionRule = New DrateTix.FMerge_LookUp
         Me.btnSetDefaultDir = New System.Windows.Forms.Button
         Me.tabInfomation.SuspendLayout()
         Me.tabpSummary.SuspendLayout()
@@ -128,7 +128,7 @@ Partial Class Trx_NTFSV2_SubGroup_Export
         'txtDefaultLoc
         '
         Me.txtDefaultLoc.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtDefaultLoc.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtDefaultLoc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDefaultLoc.Enabled = False
         Me.txtDefaultLoc.Location = New System.Drawing.Point(122, 98)
         Me.txtDefaultLoc.Name = "txtDefaultLoc"
@@ -170,7 +170,7 @@ Partial Class Trx_NTFSV2_SubGroup_Export
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(122, 124)
         Me.txtFileName.Name = "txtFileName"
         Me.txtFileName.Size = New System.Drawing.Size(326, 20)
@@ -194,7 +194,7 @@ Partial Class Trx_NTFSV2_SubGroup_Export
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.String
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -203,7 +203,7 @@ Partial Class Trx_NTFSV2_SubGroup_Export
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.SetQuerry
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -220,7 +220,7 @@ Partial Class Trx_NTFSV2_SubGroup_Export
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.DralaNor_LookUp.intDataType.String
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -229,7 +229,7 @@ Partial Class Trx_NTFSV2_SubGroup_Export
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Table
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -291,7 +291,7 @@ Partial Class Trx_NTFSV2_SubGroup_Export
         Me.cboTemplate.assemblyName = ""
         Me.cboTemplate.BackColor = System.Drawing.Color.Transparent
         Me.cboTemplate.ConnectionString = Nothing
-        Me.cboTemplate.DataType = DrateTix.DralaNor_LookUp.intDataType.String
+        Me.cboTemplate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTemplate.DecimalPoint = 0
         Me.cboTemplate.IncludeField = Nothing
         Me.cboTemplate.IncludeID = False
@@ -300,7 +300,7 @@ Partial Class Trx_NTFSV2_SubGroup_Export
         Me.cboTemplate.MaxLength = Nothing
         Me.cboTemplate.Name = "cboTemplate"
         Me.cboTemplate.OrderBy = Nothing
-        Me.cboTemplate.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Table
+        Me.cboTemplate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTemplate.ReturnValue = Nothing
         Me.cboTemplate.RowsPerPage = 0
         Me.cboTemplate.SetQuerry = Nothing
@@ -327,7 +327,7 @@ Partial Class Trx_NTFSV2_SubGroup_Export
         Me.cboConversionRule.assemblyName = "TortaLio"
         Me.cboConversionRule.BackColor = System.Drawing.Color.Transparent
         Me.cboConversionRule.ConnectionString = Nothing
-        Me.cboConversionRule.DataType = DrateTix.DralaNor_LookUp.intDataType.String
+        Me.cboConversionRule.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboConversionRule.DecimalPoint = 0
         Me.cboConversionRule.IncludeField = Nothing
         Me.cboConversionRule.IncludeID = False
@@ -336,7 +336,7 @@ Partial Class Trx_NTFSV2_SubGroup_Export
         Me.cboConversionRule.MaxLength = Nothing
         Me.cboConversionRule.Name = "cboConversionRule"
         Me.cboConversionRule.OrderBy = Nothing
-        Me.cboConversionRule.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Table
+        Me.cboConversionRule.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboConversionRule.ReturnValue = Nothing
         Me.cboConversionRule.RowsPerPage = 0
         Me.cboConversionRule.SetQuerry = Nothing
@@ -371,21 +371,21 @@ Partial Class Trx_NTFSV2_SubGroup_Export
 
     End Sub
     Friend WithEvents btnBrowse As System.Windows.Forms.Button
-    Friend WithEvents txtDefaultLoc As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtDefaultLoc As DrateTix.FMerge_TextBox
     Friend WithEvents lblLocation As System.Windows.Forms.Label
     Friend WithEvents chkDefaultName As System.Windows.Forms.CheckBox
     Friend WithEvents lblFileName As System.Windows.Forms.Label
-    Friend WithEvents txtFileName As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtFileName As DrateTix.FMerge_TextBox
     Friend WithEvents lblPeriod As System.Windows.Forms.Label
-    Friend WithEvents cboPeriod As DrateTix.DralaNor_LookUp
-    Friend WithEvents cboGroup As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
     Friend WithEvents lblGroup As System.Windows.Forms.Label
     Public WithEvents chkTemplatePlan As System.Windows.Forms.CheckBox
     Public WithEvents chkAllTemplate As System.Windows.Forms.CheckBox
     Friend WithEvents lblTemplate As System.Windows.Forms.Label
-    Friend WithEvents cboTemplate As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboTemplate As DrateTix.FMerge_LookUp
     Friend WithEvents lblConversionRule As System.Windows.Forms.Label
-    Friend WithEvents cboConversionRule As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboConversionRule As DrateTix.FMerge_LookUp
     Friend WithEvents btnSetDefaultDir As System.Windows.Forms.Button
 
 End Class

@@ -84,7 +84,7 @@ Public Class Trx_NTFSV2_SubGroup_Export
         End If
     End Sub
 
-    Private Sub cboTemplateDataBinding(ByRef cboLookup As DrateTix.DralaNor_LookUp)
+    Private Sub cboTemplateDataBinding(ByRef cboLookup As DrateTix.FMerge_LookUp)
 
         With cboTemplate.frmLookUpDGV.dgvLookUp
             .Columns("Fin_Notes_Code").Visible = False
@@ -95,7 +95,7 @@ Public Class Trx_NTFSV2_SubGroup_Export
 
     End Sub
 
-    Private Sub cboTemplatePlanDataBinding(ByRef cboLookup As DrateTix.DralaNor_LookUp)
+    Private Sub cboTemplatePlanDataBinding(ByRef cboLookup As DrateTix.FMerge_LookUp)
 
         With cboTemplate.frmLookUpDGV.dgvLookUp
             .Columns("Fin_Notes_TemplatePlan_Code").Visible = False

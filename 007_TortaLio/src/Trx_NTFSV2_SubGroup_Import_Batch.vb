@@ -3,7 +3,7 @@ Imports FMergeBusiness
 Imports System.IO
 
 Public Class Trx_NTFSV2_SubGroup_Import_Batch
-    Inherits TortaLio.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Common Declaration"
     Private pclsTrxNTFSV2SubGroupImportBatch As New clsTrxNTFSV2SubGroupImportBatch

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_NTFSV2_SubGrp_Comment
-    Inherits FMergeBusiness.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -123,7 +123,7 @@ Partial Class Trx_NTFSV2_SubGrp_Comment
         Me.cboGroup.assemblyName = "ObreRix"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -132,7 +132,7 @@ Partial Class Trx_NTFSV2_SubGrp_Comment
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DBTable
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -180,7 +180,7 @@ Partial Class Trx_NTFSV2_SubGrp_Comment
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -189,7 +189,7 @@ Partial Class Trx_NTFSV2_SubGrp_Comment
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DBTable
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -227,7 +227,7 @@ Partial Class Trx_NTFSV2_SubGrp_Comment
         '
         'txtCommentOne
         '
-        Me.txtCommentOne.DataType = DrateTix.FMerge_TextBox.intDataType.CharType
+        Me.txtCommentOne.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCommentOne.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCommentOne.Location = New System.Drawing.Point(128, 134)
         Me.txtCommentOne.MaxLength = 2500
@@ -277,7 +277,7 @@ Partial Class Trx_NTFSV2_SubGrp_Comment
         Me.cboTemplate.assemblyName = "TortaLio"
         Me.cboTemplate.BackColor = System.Drawing.Color.Transparent
         Me.cboTemplate.ConnectionString = Nothing
-        Me.cboTemplate.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboTemplate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTemplate.DecimalPoint = 0
         Me.cboTemplate.IncludeField = Nothing
         Me.cboTemplate.IncludeID = False
@@ -286,7 +286,7 @@ Partial Class Trx_NTFSV2_SubGrp_Comment
         Me.cboTemplate.MaxLength = Nothing
         Me.cboTemplate.Name = "cboTemplate"
         Me.cboTemplate.OrderBy = Nothing
-        Me.cboTemplate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DBTable
+        Me.cboTemplate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTemplate.ReturnValue = Nothing
         Me.cboTemplate.RowsPerPage = 0
         Me.cboTemplate.SetQuerry = Nothing
@@ -307,7 +307,7 @@ Partial Class Trx_NTFSV2_SubGrp_Comment
         '
         'txtCommentTwo
         '
-        Me.txtCommentTwo.DataType = DrateTix.FMerge_TextBox.intDataType.CharType
+        Me.txtCommentTwo.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCommentTwo.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCommentTwo.Location = New System.Drawing.Point(128, 196)
         Me.txtCommentTwo.MaxLength = 2500

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class W_BatchNTFSVarPostv2
-    Inherits DralaNorBusiness.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -28,9 +28,9 @@ Partial Class W_BatchNTFSVarPostv2
         Me.rdPeriod = New System.Windows.Forms.RadioButton()
         Me.rdYTD = New System.Windows.Forms.RadioButton()
         Me.lblAggregateCode2 = New System.Windows.Forms.Label()
-        Me.txtAggregate = New DrateTix.DralaNor_TextBox()
+        Me.txtAggregate = New DrateTix.FMerge_TextBox()
         Me.Label2 = New System.Windows.Forms.Label()
-        Me.cboNTFSBatch = New DrateTix.DralaNor_LookUp()
+        Me.cboNTFSBatch = New DrateTix.FMerge_LookUp()
         Me.chkNTFSBatch = New System.Windows.Forms.CheckBox()
         Me.chkTemplatePlan = New System.Windows.Forms.CheckBox()
         Me.chkAllTemplate = New System.Windows.Forms.CheckBox()
@@ -39,17 +39,17 @@ Partial Class W_BatchNTFSVarPostv2
         Me.chkShowAll = New System.Windows.Forms.CheckBox()
         Me.lblDetailLine = New System.Windows.Forms.Label()
         Me.lblTemplate = New System.Windows.Forms.Label()
-        Me.cboTemplate = New DrateTix.DralaNor_LookUp()
+        Me.cboTemplate = New DrateTix.FMerge_LookUp()
         Me.lblBatchDesc = New System.Windows.Forms.Label()
-        Me.cboBatch = New DrateTix.DralaNor_LookUp()
+        Me.cboBatch = New DrateTix.FMerge_LookUp()
         Me.lblDetails = New System.Windows.Forms.Label()
         Me.lblPeriod = New System.Windows.Forms.Label()
-        Me.cboPeriod = New DrateTix.DralaNor_LookUp()
-        Me.dgvDetails = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.cboPeriod = New DrateTix.FMerge_LookUp()
+        Me.dgvDetails = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.lblTotal = New System.Windows.Forms.Label()
-        Me.txtTotal = New DrateTix.DralaNor_TextBox()
-        Me.dgResult = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
-        Me.cboEntity = New DrateTix.DralaNor_LookUp()
+        Me.txtTotal = New DrateTix.FMerge_TextBox()
+        Me.dgResult = New DrateTix.FMerge_DataGridViewEntry(Me.components)
+        Me.cboEntity = New DrateTix.FMerge_LookUp()
         Me.lblEntity = New System.Windows.Forms.Label()
         Me.tabInfomation.SuspendLayout()
         Me.tabpSummary.SuspendLayout()
@@ -174,7 +174,7 @@ Partial Class W_BatchNTFSVarPostv2
         '
         'txtAggregate
         '
-        Me.txtAggregate.DataType = DrateTix.DralaNor_TextBox.intDataType.All
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate.Location = New System.Drawing.Point(618, 56)
         Me.txtAggregate.MaxLength = 100
         Me.txtAggregate.Name = "txtAggregate"
@@ -200,7 +200,7 @@ Partial Class W_BatchNTFSVarPostv2
         Me.cboNTFSBatch.assemblyName = ""
         Me.cboNTFSBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboNTFSBatch.ConnectionString = Nothing
-        Me.cboNTFSBatch.DataType = DrateTix.DralaNor_LookUp.intDataType.All
+        Me.cboNTFSBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNTFSBatch.DecimalPoint = CType(0, Short)
         Me.cboNTFSBatch.Enabled = False
         Me.cboNTFSBatch.IncludeField = Nothing
@@ -210,7 +210,7 @@ Partial Class W_BatchNTFSVarPostv2
         Me.cboNTFSBatch.MaxLength = Nothing
         Me.cboNTFSBatch.Name = "cboNTFSBatch"
         Me.cboNTFSBatch.OrderBy = Nothing
-        Me.cboNTFSBatch.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.LookupTable
+        Me.cboNTFSBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNTFSBatch.ReturnValue = Nothing
         Me.cboNTFSBatch.RowsPerPage = 0
         Me.cboNTFSBatch.SetQuerry = Nothing
@@ -318,7 +318,7 @@ Partial Class W_BatchNTFSVarPostv2
         Me.cboTemplate.assemblyName = ""
         Me.cboTemplate.BackColor = System.Drawing.Color.Transparent
         Me.cboTemplate.ConnectionString = Nothing
-        Me.cboTemplate.DataType = DrateTix.DralaNor_LookUp.intDataType.All
+        Me.cboTemplate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTemplate.DecimalPoint = CType(0, Short)
         Me.cboTemplate.IncludeField = Nothing
         Me.cboTemplate.IncludeID = False
@@ -327,7 +327,7 @@ Partial Class W_BatchNTFSVarPostv2
         Me.cboTemplate.MaxLength = Nothing
         Me.cboTemplate.Name = "cboTemplate"
         Me.cboTemplate.OrderBy = Nothing
-        Me.cboTemplate.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.LookupTable
+        Me.cboTemplate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTemplate.ReturnValue = Nothing
         Me.cboTemplate.RowsPerPage = 0
         Me.cboTemplate.SetQuerry = Nothing
@@ -354,7 +354,7 @@ Partial Class W_BatchNTFSVarPostv2
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.DralaNor_LookUp.intDataType.All
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = CType(0, Short)
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -363,7 +363,7 @@ Partial Class W_BatchNTFSVarPostv2
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.LookupTable
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -401,7 +401,7 @@ Partial Class W_BatchNTFSVarPostv2
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.All
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = CType(0, Short)
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -410,7 +410,7 @@ Partial Class W_BatchNTFSVarPostv2
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.DBTable
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -458,7 +458,7 @@ Partial Class W_BatchNTFSVarPostv2
         '
         'txtTotal
         '
-        Me.txtTotal.DataType = DrateTix.DralaNor_TextBox.intDataType.All
+        Me.txtTotal.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotal.Enabled = False
         Me.txtTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotal.Location = New System.Drawing.Point(346, 220)
@@ -494,7 +494,7 @@ Partial Class W_BatchNTFSVarPostv2
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.DralaNor_LookUp.intDataType.All
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = CType(0, Short)
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -503,7 +503,7 @@ Partial Class W_BatchNTFSVarPostv2
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.LookupTable
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -545,27 +545,27 @@ Partial Class W_BatchNTFSVarPostv2
     Friend WithEvents pnlHeaderInfo As System.Windows.Forms.Panel
     Friend WithEvents ChkAll As System.Windows.Forms.CheckBox
     Friend WithEvents lblAggregateCode2 As System.Windows.Forms.Label
-    Friend WithEvents txtAggregate As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtAggregate As DrateTix.FMerge_TextBox
     Friend WithEvents lblBatchDesc As System.Windows.Forms.Label
-    Friend WithEvents cboBatch As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboBatch As DrateTix.FMerge_LookUp
     Friend WithEvents chkShowAll As System.Windows.Forms.CheckBox
     Friend WithEvents lblDetails As System.Windows.Forms.Label
     Friend WithEvents lblPeriod As System.Windows.Forms.Label
-    Friend WithEvents cboPeriod As DrateTix.DralaNor_LookUp
-    Friend WithEvents dgvDetails As DrateTix.DralaNor_DataGridViewEntry
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents dgvDetails As DrateTix.FMerge_DataGridViewEntry
     Public WithEvents chkTemplatePlan As System.Windows.Forms.CheckBox
     Public WithEvents chkAllTemplate As System.Windows.Forms.CheckBox
     Friend WithEvents lblDetailLine As System.Windows.Forms.Label
     Friend WithEvents lblTemplate As System.Windows.Forms.Label
-    Friend WithEvents cboTemplate As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboTemplate As DrateTix.FMerge_LookUp
     Friend WithEvents lblTotal As System.Windows.Forms.Label
-    Friend WithEvents txtTotal As DrateTix.DralaNor_TextBox
-    Friend WithEvents dgResult As DrateTix.DralaNor_DataGridViewEntry
-    Friend WithEvents cboEntity As DrateTix.DralaNor_LookUp
+    Friend WithEvents txtTotal As DrateTix.FMerge_TextBox
+    Friend WithEvents dgResult As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
     Friend WithEvents lblEntity As System.Windows.Forms.Label
     Friend WithEvents lblSeperateLine As System.Windows.Forms.Label
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents cboNTFSBatch As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboNTFSBatch As DrateTix.FMerge_LookUp
     Public WithEvents chkNTFSBatch As System.Windows.Forms.CheckBox
     Friend WithEvents rdPeriod As System.Windows.Forms.RadioButton
     Friend WithEvents rdYTD As System.Windows.Forms.RadioButton

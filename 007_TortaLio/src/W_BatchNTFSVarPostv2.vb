@@ -1,5 +1,5 @@
 Imports DrateTix
-Imports DrateTix.DralaNor_LookUp
+Imports DrateTix.FMerge_LookUp
 Imports DralaNorBusiness
 Imports DralaNorBusiness.clsData
 Imports DralaNorBusiness.clsError
@@ -15,7 +15,7 @@ Imports RalviRel
 ''' the entry form. Each row's outcome is shown in its Status and Progress cells.
 ''' </summary>
 Public Class W_BatchNTFSVarPostv2
-    Inherits DralaNorBusiness.bsForm
+    Inherits DrateTix.bsForm
 
     Private pclsBatchNTFSVarPostV2 As New clsBatchNTFSVarPostV2
     Private pclsNTFSVarPostEntryV2 As New clsNTFSVarPostEntryV2
@@ -426,7 +426,7 @@ Public Class W_BatchNTFSVarPostv2
 
     End Sub
 
-    Private Sub cboTemplateDataBinding(ByRef cboLookup As DralaNor_LookUp)
+    Private Sub cboTemplateDataBinding(ByRef cboLookup As FMerge_LookUp)
         With CType(Me.cboTemplate.frmLookUpDGV, frmLookUp).dgvLookUp
             .Columns("Fin_Notes_Code").Visible = False
             .Columns("Code").HeaderText = "Code"
@@ -435,7 +435,7 @@ Public Class W_BatchNTFSVarPostv2
         End With
     End Sub
 
-    Private Sub cboTemplatePlanDataBinding(ByRef cboLookup As DralaNor_LookUp)
+    Private Sub cboTemplatePlanDataBinding(ByRef cboLookup As FMerge_LookUp)
         With CType(Me.cboTemplate.frmLookUpDGV, frmLookUp).dgvLookUp
             .Columns("Fin_Notes_TemplatePlan_Code").Visible = False
             .Columns("Code").HeaderText = "Code"

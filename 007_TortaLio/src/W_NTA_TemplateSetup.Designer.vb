@@ -575,7 +575,7 @@ Partial Class W_NTA_TemplateSetup
         '
         'txtCommentTwo
         '
-        Me.txtCommentTwo.DataType = DrateTix.FMerge_TextBox.intDataType.Default
+        Me.txtCommentTwo.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCommentTwo.Location = New System.Drawing.Point(158, 146)
         Me.txtCommentTwo.MaxLength = 1000
         Me.txtCommentTwo.Multiline = True
@@ -609,7 +609,7 @@ Partial Class W_NTA_TemplateSetup
         '
         'txtCommentOne
         '
-        Me.txtCommentOne.DataType = DrateTix.FMerge_TextBox.intDataType.Default
+        Me.txtCommentOne.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCommentOne.Location = New System.Drawing.Point(158, 40)
         Me.txtCommentOne.MaxLength = 1000
         Me.txtCommentOne.Multiline = True
@@ -978,7 +978,7 @@ Partial Class W_NTA_TemplateSetup
         '
         'txtHeader
         '
-        Me.txtHeader.DataType = DrateTix.FMerge_TextBox.intDataType.Default
+        Me.txtHeader.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtHeader.Location = New System.Drawing.Point(158, 87)
         Me.txtHeader.MaxLength = 500
         Me.txtHeader.Multiline = True
@@ -1010,7 +1010,7 @@ Partial Class W_NTA_TemplateSetup
         '
         'txtReportCode
         '
-        Me.txtReportCode.DataType = DrateTix.FMerge_TextBox.intDataType.Default
+        Me.txtReportCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtReportCode.Location = New System.Drawing.Point(158, 35)
         Me.txtReportCode.MaxLength = 100
         Me.txtReportCode.Name = "txtReportCode"
@@ -1029,7 +1029,7 @@ Partial Class W_NTA_TemplateSetup
         '
         'txtReportName
         '
-        Me.txtReportName.DataType = DrateTix.FMerge_TextBox.intDataType.Default
+        Me.txtReportName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtReportName.Location = New System.Drawing.Point(158, 61)
         Me.txtReportName.MaxLength = 29
         Me.txtReportName.Multiline = True

@@ -46,7 +46,7 @@ Partial Class W_NTFS_TemplateSetup
     Friend WithEvents Label30 As System.Windows.Forms.Label
     Friend WithEvents lblInformationOption As System.Windows.Forms.Label
     Friend WithEvents lblReportName As System.Windows.Forms.Label
-    Friend WithEvents txtReportName As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtReportName As DrateTix.FMerge_TextBox
     Friend WithEvents WizardCriteria As DrateTix.UI.Wizard.WizardPage
     Friend WithEvents Panel6 As System.Windows.Forms.Panel
     Friend WithEvents lblCriteriaMain As System.Windows.Forms.Label
@@ -59,7 +59,7 @@ Partial Class W_NTFS_TemplateSetup
     Friend WithEvents Label43 As System.Windows.Forms.Label
     Friend WithEvents Label44 As System.Windows.Forms.Label
     Friend WithEvents lblCriteriaText As System.Windows.Forms.Label
-    Public WithEvents dgFormula As DrateTix.DralaNor_DataGridViewEntry
+    Public WithEvents dgFormula As DrateTix.FMerge_DataGridViewEntry
     Friend WithEvents WizardPreview As DrateTix.UI.Wizard.WizardPage
     Friend WithEvents Panel7 As System.Windows.Forms.Panel
     Friend WithEvents lblReviewMain As System.Windows.Forms.Label

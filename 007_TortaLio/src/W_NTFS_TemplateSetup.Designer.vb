@@ -18,9 +18,9 @@ Partial Class W_NTFS_TemplateSetup
         Me.chkCategoryAlternateText = New System.Windows.Forms.CheckBox
         Me.chkShowHiddenDesc = New System.Windows.Forms.CheckBox
         Me.chkShowHiddenRow = New System.Windows.Forms.CheckBox
-        Me.cboTransaction = New DrateTix.DralaNor_LookUp
+        Me.cboTransaction = New DrateTix.FMerge_LookUp
         Me.lblTransaction = New System.Windows.Forms.Label
-        Me.cboCategory = New DrateTix.DralaNor_LookUp
+        Me.cboCategory = New DrateTix.FMerge_LookUp
         Me.lblLevel = New System.Windows.Forms.Label
         Me.chkAllowPreviousRpt = New System.Windows.Forms.CheckBox
         Me.chkRemoveZero = New System.Windows.Forms.CheckBox
@@ -58,10 +58,10 @@ Partial Class W_NTFS_TemplateSetup
         Me.Panel12 = New System.Windows.Forms.Panel
         Me.Panel13 = New System.Windows.Forms.Panel
         Me.lblCommentTwo = New System.Windows.Forms.Label
-        Me.txtCommentTwo = New DrateTix.DralaNor_TextBox
+        Me.txtCommentTwo = New DrateTix.FMerge_TextBox
         Me.lblExtraInforLine = New System.Windows.Forms.Label
         Me.lblCommentOne = New System.Windows.Forms.Label
-        Me.txtCommentOne = New DrateTix.DralaNor_TextBox
+        Me.txtCommentOne = New DrateTix.FMerge_TextBox
         Me.lblExtraInforDetail = New System.Windows.Forms.Label
         Me.lblExtraInforTitle = New System.Windows.Forms.Label
         Me.Panel4 = New System.Windows.Forms.Panel
@@ -79,7 +79,7 @@ Partial Class W_NTFS_TemplateSetup
         Me.Label21 = New System.Windows.Forms.Label
         Me.WizardCriteria = New DrateTix.UI.Wizard.WizardPage
         Me.Panel6 = New System.Windows.Forms.Panel
-        Me.dgFormula = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.dgFormula = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.lblCriteriaText = New System.Windows.Forms.Label
         Me.lblCriteriaMain = New System.Windows.Forms.Label
         Me.Panel8 = New System.Windows.Forms.Panel
@@ -99,7 +99,7 @@ Partial Class W_NTFS_TemplateSetup
         Me.Panel24 = New System.Windows.Forms.Panel
         Me.chkSunTranxSelectAll = New System.Windows.Forms.CheckBox
         Me.chkSubTranxLockUnselect = New System.Windows.Forms.CheckBox
-        Me.dgvSubTranx = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.dgvSubTranx = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.lblNTFSSubTranxHeader = New System.Windows.Forms.Label
         Me.Panel17 = New System.Windows.Forms.Panel
         Me.BlendPanel11 = New VbPowerPack.BlendPanel
@@ -118,7 +118,7 @@ Partial Class W_NTFS_TemplateSetup
         Me.Panel22 = New System.Windows.Forms.Panel
         Me.chkSectionSelectAll = New System.Windows.Forms.CheckBox
         Me.chkSectionLockUnselect = New System.Windows.Forms.CheckBox
-        Me.dgvSection = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.dgvSection = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.lblNTFSSectionHeader = New System.Windows.Forms.Label
         Me.Panel16 = New System.Windows.Forms.Panel
         Me.BlendPanel10 = New VbPowerPack.BlendPanel
@@ -137,7 +137,7 @@ Partial Class W_NTFS_TemplateSetup
         Me.Panel20 = New System.Windows.Forms.Panel
         Me.chkSubCatTypeSelectAll = New System.Windows.Forms.CheckBox
         Me.chkSubCatLockUnselect = New System.Windows.Forms.CheckBox
-        Me.dgvSubCategory = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.dgvSubCategory = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.lblNTFSSubCategoryHeader = New System.Windows.Forms.Label
         Me.Panel15 = New System.Windows.Forms.Panel
         Me.BlendPanel9 = New VbPowerPack.BlendPanel
@@ -156,7 +156,7 @@ Partial Class W_NTFS_TemplateSetup
         Me.Panel18 = New System.Windows.Forms.Panel
         Me.chkCategoryTypeSelectAll = New System.Windows.Forms.CheckBox
         Me.chkCategoryLockUnselect = New System.Windows.Forms.CheckBox
-        Me.dgvCategoryType = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.dgvCategoryType = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.lblCategoryTypeHeader = New System.Windows.Forms.Label
         Me.Panel14 = New System.Windows.Forms.Panel
         Me.BlendPanel8 = New VbPowerPack.BlendPanel
@@ -175,12 +175,12 @@ Partial Class W_NTFS_TemplateSetup
         Me.Panel3 = New System.Windows.Forms.Panel
         Me.pnlInformation = New System.Windows.Forms.Panel
         Me.lblHeader = New System.Windows.Forms.Label
-        Me.txtHeader = New DrateTix.DralaNor_TextBox
+        Me.txtHeader = New DrateTix.FMerge_TextBox
         Me.lblInformationOptionLine = New System.Windows.Forms.Label
         Me.lblReportCode = New System.Windows.Forms.Label
-        Me.txtReportCode = New DrateTix.DralaNor_TextBox
+        Me.txtReportCode = New DrateTix.FMerge_TextBox
         Me.lblReportName = New System.Windows.Forms.Label
-        Me.txtReportName = New DrateTix.DralaNor_TextBox
+        Me.txtReportName = New DrateTix.FMerge_TextBox
         Me.lblInformationOption = New System.Windows.Forms.Label
         Me.lblInformationMain = New System.Windows.Forms.Label
         Me.Panel5 = New System.Windows.Forms.Panel
@@ -200,7 +200,7 @@ Partial Class W_NTFS_TemplateSetup
         Me.Panel1 = New System.Windows.Forms.Panel
         Me.pnlEntity = New System.Windows.Forms.Panel
         Me.lblSelectProcessOptionLine = New System.Windows.Forms.Label
-        Me.dgListReport = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.dgListReport = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.rbtnDelete = New System.Windows.Forms.RadioButton
         Me.rbtnProcess = New System.Windows.Forms.RadioButton
         Me.lblSelectionOption = New System.Windows.Forms.Label
@@ -425,7 +425,7 @@ Partial Class W_NTFS_TemplateSetup
         Me.cboTransaction.assemblyName = Nothing
         Me.cboTransaction.BackColor = System.Drawing.Color.Transparent
         Me.cboTransaction.ConnectionString = Nothing
-        Me.cboTransaction.DataType = DrateTix.DralaNor_LookUp.intDataType.TextBox
+        Me.cboTransaction.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTransaction.DecimalPoint = 0
         Me.cboTransaction.IncludeField = Nothing
         Me.cboTransaction.IncludeID = False
@@ -434,7 +434,7 @@ Partial Class W_NTFS_TemplateSetup
         Me.cboTransaction.MaxLength = Nothing
         Me.cboTransaction.Name = "cboTransaction"
         Me.cboTransaction.OrderBy = Nothing
-        Me.cboTransaction.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.None
+        Me.cboTransaction.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTransaction.ReturnValue = Nothing
         Me.cboTransaction.RowsPerPage = 0
         Me.cboTransaction.SetQuerry = Nothing
@@ -462,7 +462,7 @@ Partial Class W_NTFS_TemplateSetup
         Me.cboCategory.assemblyName = Nothing
         Me.cboCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboCategory.ConnectionString = Nothing
-        Me.cboCategory.DataType = DrateTix.DralaNor_LookUp.intDataType.TextBox
+        Me.cboCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCategory.DecimalPoint = 0
         Me.cboCategory.IncludeField = Nothing
         Me.cboCategory.IncludeID = False
@@ -471,7 +471,7 @@ Partial Class W_NTFS_TemplateSetup
         Me.cboCategory.MaxLength = Nothing
         Me.cboCategory.Name = "cboCategory"
         Me.cboCategory.OrderBy = Nothing
-        Me.cboCategory.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.None
+        Me.cboCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCategory.ReturnValue = Nothing
         Me.cboCategory.RowsPerPage = 0
         Me.cboCategory.SetQuerry = Nothing
@@ -906,7 +906,7 @@ Partial Class W_NTFS_TemplateSetup
         '
         'txtCommentTwo
         '
-        Me.txtCommentTwo.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtCommentTwo.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCommentTwo.Location = New System.Drawing.Point(158, 146)
         Me.txtCommentTwo.MaxLength = 1000
         Me.txtCommentTwo.Multiline = True
@@ -939,7 +939,7 @@ Partial Class W_NTFS_TemplateSetup
         '
         'txtCommentOne
         '
-        Me.txtCommentOne.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtCommentOne.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCommentOne.Location = New System.Drawing.Point(158, 40)
         Me.txtCommentOne.MaxLength = 1000
         Me.txtCommentOne.Multiline = True
@@ -2271,7 +2271,7 @@ Partial Class W_NTFS_TemplateSetup
         '
         'txtHeader
         '
-        Me.txtHeader.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtHeader.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtHeader.Location = New System.Drawing.Point(158, 87)
         Me.txtHeader.MaxLength = 500
         Me.txtHeader.Multiline = True
@@ -2303,7 +2303,7 @@ Partial Class W_NTFS_TemplateSetup
         '
         'txtReportCode
         '
-        Me.txtReportCode.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtReportCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtReportCode.Location = New System.Drawing.Point(158, 35)
         Me.txtReportCode.MaxLength = 8
         Me.txtReportCode.Name = "txtReportCode"
@@ -2322,7 +2322,7 @@ Partial Class W_NTFS_TemplateSetup
         '
         'txtReportName
         '
-        Me.txtReportName.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtReportName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtReportName.Location = New System.Drawing.Point(158, 61)
         Me.txtReportName.MaxLength = 29
         Me.txtReportName.Multiline = True

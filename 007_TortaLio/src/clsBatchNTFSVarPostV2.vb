@@ -35,10 +35,10 @@ Public Class clsBatchNTFSVarPostV2
     End Function
 #End Region
 
-    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.DralaNor_LookUp, _
-                                 ByRef cboPeriod As DrateTix.DralaNor_LookUp, _
-                                 ByRef cboBatch As DrateTix.DralaNor_LookUp, _
-                                 ByRef cboTemplate As DrateTix.DralaNor_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, _
+                                 ByRef cboPeriod As DrateTix.FMerge_LookUp, _
+                                 ByRef cboBatch As DrateTix.FMerge_LookUp, _
+                                 ByRef cboTemplate As DrateTix.FMerge_LookUp, _
                                  ByRef lblPeriod As System.Windows.Forms.Label, _
                                  ByRef chkTemplatePlan As System.Windows.Forms.CheckBox) As Boolean
 
@@ -105,8 +105,8 @@ Public Class clsBatchNTFSVarPostV2
         End Try
     End Function
 
-    Public Function gf_dgvInitialize(ByRef dgvSummary As DrateTix.DralaNor_DataGridViewEntry, _
-                                     ByRef cboBatch As DrateTix.DralaNor_LookUp, _
+    Public Function gf_dgvInitialize(ByRef dgvSummary As DrateTix.FMerge_DataGridViewEntry, _
+                                     ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                      ByRef IEntityType As Integer) As Boolean
 
         Try
@@ -171,13 +171,13 @@ Public Class clsBatchNTFSVarPostV2
                 .Columns(8).Name = "Remark"
                 .Columns(8).Width = Len(.Columns(8).HeaderText) * 21
 
-                .Columns.Insert(9, New DrateTix.DralaNor_DataGridViewEntry.ProgressColumn)
+                .Columns.Insert(9, New DrateTix.FMerge_DataGridViewEntry.ProgressColumn)
                 .Columns(9).HeaderText = "Progress"
                 .Columns(9).Name = "Progress"
                 .Columns(9).Width = Len(.Columns(9).HeaderText) * 16
                 .Columns(9).ReadOnly = True
 
-                .Columns.Insert(10, New DrateTix.DralaNor_DataGridViewEntry.DralaNor_TextBox)
+                .Columns.Insert(10, New DrateTix.FMerge_DataGridViewEntry.FMerge_TextBox)
                 .Columns(10).HeaderText = "Status"
                 .Columns(10).Name = "Status"
                 .Columns(10).Width = Len(.Columns(10).HeaderText) * 21
@@ -202,12 +202,12 @@ Public Class clsBatchNTFSVarPostV2
     End Function
 
     Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
-                                ByRef dgvDetail As DrateTix.DralaNor_DataGridViewEntry, _
-                                ByRef cboBatch As DrateTix.DralaNor_LookUp, _
-                                ByRef cboPeriod As DrateTix.DralaNor_LookUp, _
+                                ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+                                ByRef cboBatch As DrateTix.FMerge_LookUp, _
+                                ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                 ByRef chkAllTemplate As CheckBox, _
-                                ByRef cboTemplate As DrateTix.DralaNor_LookUp, _
-                                ByRef txtAggregate As DrateTix.DralaNor_TextBox, _
+                                ByRef cboTemplate As DrateTix.FMerge_LookUp, _
+                                ByRef txtAggregate As DrateTix.FMerge_TextBox, _
                                 Optional ByVal sType As String = "Save") As Boolean
         Try
             gf_Validate = True
@@ -278,7 +278,7 @@ Public Class clsBatchNTFSVarPostV2
 
     End Function
 
-    Public Function gf_ValidateCopy(ByRef dgvDetails As DrateTix.DralaNor_DataGridViewEntry) As Boolean
+    Public Function gf_ValidateCopy(ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
 
         Try
             gf_ValidateCopy = False
@@ -304,12 +304,12 @@ Public Class clsBatchNTFSVarPostV2
         End Try
 
     End Function
-    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.DralaNor_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                   ByRef strBatchName As String, _
-                                  ByRef cboTemplate As DrateTix.DralaNor_LookUp, _
+                                  ByRef cboTemplate As DrateTix.FMerge_LookUp, _
                                   ByRef chkAllTemplate As CheckBox, _
                                   ByRef chkTemplatePlan As CheckBox, _
-                                  ByRef txtAggregate As DrateTix.DralaNor_TextBox, _
+                                  ByRef txtAggregate As DrateTix.FMerge_TextBox, _
                                   ByRef sFormName As String) As Boolean
 
         Dim strSql As String
@@ -476,9 +476,9 @@ Public Class clsBatchNTFSVarPostV2
         End Try
     End Function
 
-    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.DralaNor_DataGridViewEntry, _
-                                      ByRef cboBatch As DrateTix.DralaNor_LookUp, _
-                                      ByRef cboTemplate As DrateTix.DralaNor_LookUp, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+                                      ByRef cboBatch As DrateTix.FMerge_LookUp, _
+                                      ByRef cboTemplate As DrateTix.FMerge_LookUp, _
                                       ByRef chkAllTemplate As CheckBox, _
                                       ByRef chkAll As CheckBox, _
                                       ByRef chkTemplatePlan As CheckBox, _
@@ -627,8 +627,8 @@ Public Class clsBatchNTFSVarPostV2
     End Function
 
 #Region "Reversal Process"
-    Public Function gf_ReversePreviousJournal(ByRef cboEntity As DrateTix.DralaNor_LookUp, _
-                                                    ByRef cboPeriod As DrateTix.DralaNor_LookUp, _
+    Public Function gf_ReversePreviousJournal(ByRef cboEntity As DrateTix.FMerge_LookUp, _
+                                                    ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                                     ByRef sAggregateCode As String, _
                                                     ByRef sJournalNo As String, _
                                                     ByRef blnIsBatach As Boolean, _
@@ -706,9 +706,9 @@ Public Class clsBatchNTFSVarPostV2
 #End Region
 
 #Region "Process Data"
-    Public Function gf_ProcessData(ByRef cboEntity As DrateTix.DralaNor_LookUp, _
-                                    ByRef cboPeriod As DrateTix.DralaNor_LookUp, _
-                                    ByRef cboTemplate As DrateTix.DralaNor_LookUp, _
+    Public Function gf_ProcessData(ByRef cboEntity As DrateTix.FMerge_LookUp, _
+                                    ByRef cboPeriod As DrateTix.FMerge_LookUp, _
+                                    ByRef cboTemplate As DrateTix.FMerge_LookUp, _
                                     ByRef chkAllTemplate As CheckBox, _
                                     ByRef chkTemplatePlan As CheckBox, _
                                     ByRef lDataSet As DataSet, _
@@ -796,7 +796,7 @@ Public Class clsBatchNTFSVarPostV2
         End Try
     End Function
 
-    Public Function gf_GenerateDataGridView(ByRef dgResult As DrateTix.DralaNor_DataGridViewEntry, _
+    Public Function gf_GenerateDataGridView(ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, _
                                     ByRef lDataset As DataSet) As Boolean
         Try
             gf_GenerateDataGridView = True

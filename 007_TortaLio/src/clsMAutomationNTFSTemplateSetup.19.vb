@@ -18,15 +18,15 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
     ''' Builds the design grid for the template chosen in cboTemplate. It returns True unless an
     ''' exception occurs, and then it returns False with the grid left partly built.
     ''' </summary>
-    Private Function gf_InitializeDesignDGV(ByRef dgFormula As DralaNor_DataGridViewEntry, _
-                                            ByRef cboTemplate As DralaNor_LookUp) As Boolean
+    Private Function gf_InitializeDesignDGV(ByRef dgFormula As FMerge_DataGridViewEntry, _
+                                            ByRef cboTemplate As FMerge_LookUp) As Boolean
 
         Try
             Dim lintRow, lintEmptyRow As Integer
             Dim lstrSQL As String
-            Dim lcolDropDown As DralaNor_DataGridViewEntry.DropDownColumn
+            Dim lcolDropDown As FMerge_DataGridViewEntry.DropDownColumn
             Dim lstrColName, lstrColHeader As String
-            Dim lDBeginEditColumn As DralaNor_DataGridViewEntry.DataGridViewDisableButtonCell
+            Dim lDBeginEditColumn As FMerge_DataGridViewEntry.DataGridViewDisableButtonCell
             Dim ldtrValue As DataRow
             Dim lintCol, lintFoundRow As Integer
             Dim dsData As New DataSet
@@ -86,7 +86,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
 
 
                                 'Row Values
-                                lcolDropDown = New DralaNor_DataGridViewEntry.DropDownColumn
+                                lcolDropDown = New FMerge_DataGridViewEntry.DropDownColumn
                                 lcolDropDown.HeaderText = lstrColHeader
                                 lcolDropDown.Name = lstrColName
                                 lcolDropDown.Tag = "ParameterID"

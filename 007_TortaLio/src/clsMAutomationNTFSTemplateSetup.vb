@@ -75,7 +75,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
     ''' Points the template lookup at the notes setup table for the current company group, sorted by
     ''' main code.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef cboTemplate As DralaNor_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboTemplate As FMerge_LookUp) As Boolean
         Try
             With cboTemplate
                 .ConnectionString = clsConnection.strConnection
@@ -101,9 +101,9 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
     ''' Checks run in a fixed order and stop at the first failure, so the user sees only one error
     ''' at a time.
     ''' </summary>
-    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtDefaultLoc As DrateTix.DralaNor_TextBox, _
-                                ByRef blnImport As Boolean, ByRef chkDefaultName As System.Windows.Forms.CheckBox, ByRef txtFileName As DrateTix.DralaNor_TextBox, _
-                                ByRef cboTemplate As DralaNor_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, _
+                                ByRef blnImport As Boolean, ByRef chkDefaultName As System.Windows.Forms.CheckBox, ByRef txtFileName As DrateTix.FMerge_TextBox, _
+                                ByRef cboTemplate As FMerge_LookUp) As Boolean
 
         Try
             gf_Validate = True

@@ -31,7 +31,7 @@ Public Class clsMNTFSConversion
     ''' <remarks>
     ''' </remarks>
     ''' -----------------------------------------------------------------------------
-    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.DralaNor_DataGridView_Ext) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext) As Boolean
         Try
             Dim dsData As DataSet
             Dim sSql As String
@@ -57,8 +57,8 @@ Public Class clsMNTFSConversion
     End Function
 
     Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider,
-                                ByRef txtSubCategoryCode As DrateTix.DralaNor_TextBox,
-                                ByRef txtDescription As DrateTix.DralaNor_TextBox,
+                                ByRef txtSubCategoryCode As DrateTix.FMerge_TextBox,
+                                ByRef txtDescription As DrateTix.FMerge_TextBox,
                                 ByRef sFinSubCategoryCode As String) As Boolean
         Try
             Dim sSubCategoryCode, sLetter As String
@@ -125,7 +125,7 @@ Public Class clsMNTFSConversion
     ''' -----------------------------------------------------------------------------
     Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider,
                                  ByRef iType As Integer,
-                                 ByRef txtValidatedObj As DrateTix.DralaNor_TextBox,
+                                 ByRef txtValidatedObj As DrateTix.FMerge_TextBox,
                                  ByRef sFinCode As String) As Boolean
         Try
             Dim sSql As String
@@ -256,8 +256,8 @@ Public Class clsMNTFSConversion
     End Function
 
     Public Overloads Function gf_SaveRecord(ByRef sFinCode As String,
-                                  ByRef txtSubCategoryCode As DrateTix.DralaNor_TextBox,
-                                  ByRef txtDescription As DrateTix.DralaNor_TextBox,
+                                  ByRef txtSubCategoryCode As DrateTix.FMerge_TextBox,
+                                  ByRef txtDescription As DrateTix.FMerge_TextBox,
                                   ByRef sFormName As String) As Boolean
         Try
             Dim sStoredProcedure, sModuleStatus, sCurrentExistingCode, sComment As String
@@ -412,8 +412,8 @@ Public Class clsMNTFSConversion
     ''' </remarks>
     ''' -----------------------------------------------------------------------------
     Public Overloads Function gf_RetrieveRecord(ByRef sFinSubCategoryCode As String,
-                                      ByRef txtSubCategoryCode As DrateTix.DralaNor_TextBox,
-                                      ByRef txtDescription As DrateTix.DralaNor_TextBox) As Boolean
+                                      ByRef txtSubCategoryCode As DrateTix.FMerge_TextBox,
+                                      ByRef txtDescription As DrateTix.FMerge_TextBox) As Boolean
 
         Try
             Dim sSql As String

@@ -196,7 +196,7 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
 
             ' The rule's key is taken from the selected lookup row, not from its displayed
             ' description.
-            sFin_Notes_Conversion_Code = cboNTFSConversion.get_Text("Fin_Notes_Conversion_Code")
+            sFin_Notes_Conversion_Code = cboNTFSConversion.Text("Fin_Notes_Conversion_Code")
 
             ' Both checks are scoped to the conversion rule. Type 0 rejects the same code with
             ' another description, and type 1 rejects another code with the same description, so
@@ -241,8 +241,8 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
 
             dsSubCategory = lf_ExecuteDataset(sSql, _
                                               lf_Param("@GroupCode", clsData.GroupId), _
-                                              lf_Param("@Fin_Notes_Conversion_Code", cboNTFSConversion.get_Text("Fin_Notes_Conversion_Code")), _
-                                              lf_Param("@Fin_Notes_Code", cboNTFSTemplate.get_Text("Fin_Notes_Code")), _
+                                              lf_Param("@Fin_Notes_Conversion_Code", cboNTFSConversion.Text("Fin_Notes_Conversion_Code")), _
+                                              lf_Param("@Fin_Notes_Code", cboNTFSTemplate.Text("Fin_Notes_Code")), _
                                               lf_Param("@Fin_Notes_ConversionNotes_Code", sFinCode))
 
 
@@ -389,8 +389,8 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
             End If
 
             prmGroupCode.Value = clsData.GroupId
-            prmFin_Notes_Conversion.Value = cboNTFSConversion.get_Text("Fin_Notes_Conversion_Code")
-            prmFin_Notes_Code.Value = cboNTFSTemplate.get_Text("Fin_Notes_Code")
+            prmFin_Notes_Conversion.Value = cboNTFSConversion.Text("Fin_Notes_Conversion_Code")
+            prmFin_Notes_Code.Value = cboNTFSTemplate.Text("Fin_Notes_Code")
             prmCode.Value = txtSubCategoryCode.Text
             prmDescription.Value = txtDescription.Text
             prmLoginID.Value = clsData.LoginId

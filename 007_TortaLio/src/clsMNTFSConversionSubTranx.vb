@@ -13,9 +13,9 @@ Public Class clsMNTFSConversionSubTranx
     End Function
 #End Region
 
-    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.DralaNor_DataGridView_Ext, _
-                                     ByRef cboNTFSConversion As DrateTix.DralaNor_LookUp, _
-                                     ByRef cboMainCategory As DrateTix.DralaNor_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, _
+                                     ByRef cboNTFSConversion As DrateTix.FMerge_LookUp, _
+                                     ByRef cboMainCategory As DrateTix.FMerge_LookUp) As Boolean
 
         Dim dsData As DataSet
         Dim strSQL As String
@@ -95,8 +95,8 @@ Public Class clsMNTFSConversionSubTranx
     ''' whenever the main category changes. The main key is quoted with doubled single quotes
     ''' because it is placed inside an SQL literal.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef cboMainCategory As DrateTix.DralaNor_LookUp, _
-                                     ByRef cboSubCategory As DrateTix.DralaNor_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboMainCategory As DrateTix.FMerge_LookUp, _
+                                     ByRef cboSubCategory As DrateTix.FMerge_LookUp) As Boolean
 
 
         Try
@@ -135,10 +135,10 @@ Public Class clsMNTFSConversionSubTranx
     ''' sFinSubCategoryCode means a new record; otherwise it is the key of the record being edited.
     ''' </summary>
     Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
-                                ByRef cboNTFSConversion As DrateTix.DralaNor_LookUp, _
-                                ByRef cboSubCategory As DrateTix.DralaNor_LookUp, _
-                                ByRef txtSubCategoryCode As DrateTix.DralaNor_TextBox, _
-                                ByRef txtDescription As DrateTix.DralaNor_TextBox, _
+                                ByRef cboNTFSConversion As DrateTix.FMerge_LookUp, _
+                                ByRef cboSubCategory As DrateTix.FMerge_LookUp, _
+                                ByRef txtSubCategoryCode As DrateTix.FMerge_TextBox, _
+                                ByRef txtDescription As DrateTix.FMerge_TextBox, _
                                 ByRef sFinSubCategoryCode As String) As Boolean
 
         Dim sFin_Notes_Conversion_Code As String
@@ -234,8 +234,8 @@ Public Class clsMNTFSConversionSubTranx
     ''' lookups are flagged so the user sees which pair clashes.
     ''' </summary>
     Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
-                                 ByRef cboNTFSConversion As DrateTix.DralaNor_LookUp, _
-                                 ByRef cboSubCategory As DrateTix.DralaNor_LookUp, _
+                                 ByRef cboNTFSConversion As DrateTix.FMerge_LookUp, _
+                                 ByRef cboSubCategory As DrateTix.FMerge_LookUp, _
                                  ByRef sFinCode As String) As Boolean
 
         Dim bIsValidate As Boolean
@@ -285,8 +285,8 @@ Public Class clsMNTFSConversionSubTranx
     Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                  ByRef iType As Integer, _
                                  ByRef sFin_Notes_Conversion_Code As String, _
-                                 ByRef txtSubCategoryCode As DrateTix.DralaNor_TextBox, _
-                                 ByRef txtDescription As DrateTix.DralaNor_TextBox, _
+                                 ByRef txtSubCategoryCode As DrateTix.FMerge_TextBox, _
+                                 ByRef txtDescription As DrateTix.FMerge_TextBox, _
                                  ByRef sFinCode As String) As Boolean
         '[Comment] Check different between code and name
         '[Parameter]
@@ -379,10 +379,10 @@ Public Class clsMNTFSConversionSubTranx
     ''' row is written first, and if it returns False the stored procedure never runs.
     ''' </summary>
     Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, _
-                                  ByRef cboNTFSConversion As DrateTix.DralaNor_LookUp, _
-                                  ByRef cboSubCategory As DrateTix.DralaNor_LookUp, _
-                                  ByRef txtSubCategoryCode As DrateTix.DralaNor_TextBox, _
-                                  ByRef txtDescription As DrateTix.DralaNor_TextBox, _
+                                  ByRef cboNTFSConversion As DrateTix.FMerge_LookUp, _
+                                  ByRef cboSubCategory As DrateTix.FMerge_LookUp, _
+                                  ByRef txtSubCategoryCode As DrateTix.FMerge_TextBox, _
+                                  ByRef txtDescription As DrateTix.FMerge_TextBox, _
                                   ByRef sFormName As String) As Boolean
 
         Dim BIsSave As Boolean
@@ -572,11 +572,11 @@ Public Class clsMNTFSConversionSubTranx
     ''' main category was showing before.
     ''' </summary>
     Public Overloads Function gf_RetrieveRecord(ByRef sFinSubCategoryCode As String, _
-                                      ByRef cboNTFSConversion As DrateTix.DralaNor_LookUp, _
-                                      ByRef cboMainCategory As DrateTix.DralaNor_LookUp, _
-                                      ByRef cboSubCategory As DrateTix.DralaNor_LookUp, _
-                                      ByRef txtSubCategoryCode As DrateTix.DralaNor_TextBox, _
-                                      ByRef txtDescription As DrateTix.DralaNor_TextBox) As Boolean
+                                      ByRef cboNTFSConversion As DrateTix.FMerge_LookUp, _
+                                      ByRef cboMainCategory As DrateTix.FMerge_LookUp, _
+                                      ByRef cboSubCategory As DrateTix.FMerge_LookUp, _
+                                      ByRef txtSubCategoryCode As DrateTix.FMerge_TextBox, _
+                                      ByRef txtDescription As DrateTix.FMerge_TextBox) As Boolean
 
         Dim dsData As DataSet
         Dim strSQL As String

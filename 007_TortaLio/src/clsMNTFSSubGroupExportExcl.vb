@@ -39,8 +39,8 @@ Public Class clsMNTFSSubGroupExportExcl
     ''' not listed. The conversion join is left, so a rule with no matching conversion row still
     ''' appears, with an empty description.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DralaNor_DataGridView_Ext, ByRef cboNTFSConversion As DralaNor_LookUp, _
-                                     ByRef cboTemplate As DralaNor_LookUp, ByRef cboFilter As DralaNor_LookUp, ByRef dtblResult As DataTable) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridView_Ext, ByRef cboNTFSConversion As FMerge_LookUp, _
+                                     ByRef cboTemplate As FMerge_LookUp, ByRef cboFilter As FMerge_LookUp, ByRef dtblResult As DataTable) As Boolean
         Try
             Dim sSQL As String
             Dim dtsData As DataSet
@@ -117,7 +117,7 @@ Public Class clsMNTFSSubGroupExportExcl
     ''' the cell lookups used elsewhere. The fourth is a Select checkbox for the picker grid or a
     ''' Delete button for the detail grid.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef dgvDetail As DralaNor_DataGridViewEntry, ByRef blnIsSelect As Boolean) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef blnIsSelect As Boolean) As Boolean
         Try
             With dgvDetail
                 .Rows.Clear()
@@ -165,8 +165,8 @@ Public Class clsMNTFSSubGroupExportExcl
     ''' Fills the picker grid with every candidate row for the chosen template, then applies the
     ''' result and filter hiding. Returns False without loading when no template is chosen.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef ErrorProvider As ErrorProvider, ByRef cboTemplate As DralaNor_LookUp, _
-                                     ByRef dgvSelect As DralaNor_DataGridViewEntry, ByRef dtblResult As DataTable, ByRef cboFilter As DralaNor_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef ErrorProvider As ErrorProvider, ByRef cboTemplate As FMerge_LookUp, _
+                                     ByRef dgvSelect As FMerge_DataGridViewEntry, ByRef dtblResult As DataTable, ByRef cboFilter As FMerge_LookUp) As Boolean
         Try
             gf_IntializeForm = False
 
@@ -220,7 +220,7 @@ Public Class clsMNTFSSubGroupExportExcl
     ''' It then hides rows already in dtblResult and, when a filter is chosen, rows of another cell
     ''' type.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef dgvSelect As DralaNor_DataGridViewEntry, ByRef dtblResult As DataTable, ByRef cboFilter As DralaNor_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSelect As FMerge_DataGridViewEntry, ByRef dtblResult As DataTable, ByRef cboFilter As FMerge_LookUp) As Boolean
         Try
             gf_IntializeForm = False
             Dim sCellType As String = ""
@@ -288,7 +288,7 @@ Public Class clsMNTFSSubGroupExportExcl
     ''' skipped even if ticked. Rows are appended, not replaced, so duplicates are kept out only by
     ''' the hiding done in the filter overload.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef dgvSelect As DralaNor_DataGridViewEntry, ByRef dtblResult As DataTable, ByRef dgvDetail As DralaNor_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSelect As FMerge_DataGridViewEntry, ByRef dtblResult As DataTable, ByRef dgvDetail As FMerge_DataGridViewEntry) As Boolean
         Try
             gf_IntializeForm = False
 
@@ -326,7 +326,7 @@ Public Class clsMNTFSSubGroupExportExcl
             gf_IntializeForm = False
         End Try
     End Function
-    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboTemplate As DralaNor_LookUp) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboTemplate As FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             If cboTemplate.Text.Trim() = "" Then
@@ -344,7 +344,7 @@ Public Class clsMNTFSSubGroupExportExcl
     ''' At least one visible ticked row is required. An empty grid and a grid with nothing ticked
     ''' give different messages, and both switch to TabSetup.
     ''' </summary>
-    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvSelect As DralaNor_DataGridViewEntry, ByRef TabControlDetail As TabControl) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvSelect As FMerge_DataGridViewEntry, ByRef TabControlDetail As TabControl) As Boolean
         Try
             ErrorProvider.Clear()
             gf_Validate = True
@@ -385,10 +385,10 @@ Public Class clsMNTFSSubGroupExportExcl
     ''' chosen, code unique, description unique, template and conversion pair unique, and at least
     ''' one detail row. The database checks come last, so they only run on filled-in input.
     ''' </summary>
-    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtNTAJournalRuleCode As DralaNor_TextBox, _
-                                ByRef txtDescription As DralaNor_TextBox, ByRef cboNTFSConversion As DralaNor_LookUp, _
-                                ByRef cboTemplate As DralaNor_LookUp, ByRef sFinCode As String, _
-                                ByRef dgvDetails As DralaNor_DataGridViewEntry, ByRef TabControlDetail As TabControl) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtNTAJournalRuleCode As FMerge_TextBox, _
+                                ByRef txtDescription As FMerge_TextBox, ByRef cboNTFSConversion As FMerge_LookUp, _
+                                ByRef cboTemplate As FMerge_LookUp, ByRef sFinCode As String, _
+                                ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef TabControlDetail As TabControl) As Boolean
         Try
             gf_Validate = True
             ErrorProvider.Clear()
@@ -486,7 +486,7 @@ Public Class clsMNTFSSubGroupExportExcl
     End Function
 
 
-    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtObjext As DralaNor_TextBox, ByRef sFinCode As String, ByRef iType As Integer) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtObjext As FMerge_TextBox, ByRef sFinCode As String, ByRef iType As Integer) As Boolean
         Try
 
             Dim dtsData As DataSet
@@ -535,7 +535,7 @@ Public Class clsMNTFSSubGroupExportExcl
         End Try
     End Function
 
-    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboTemplate As DralaNor_LookUp, ByRef cboNTFSConversion As DralaNor_LookUp, ByRef sFinCode As String) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboTemplate As FMerge_LookUp, ByRef cboNTFSConversion As FMerge_LookUp, ByRef sFinCode As String) As Boolean
         Try
             Dim dtsData As DataSet
             Dim sSQL As String
@@ -578,9 +578,9 @@ Public Class clsMNTFSSubGroupExportExcl
         End Try
     End Function
 
-    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef txtNTAJournalRuleCode As DralaNor_TextBox, _
-                                  ByRef txtDescription As DralaNor_TextBox, ByRef cboTemplate As DralaNor_LookUp, _
-                                  ByRef cboNTFSConversion As DralaNor_LookUp, ByRef dgvDetail As DralaNor_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef txtNTAJournalRuleCode As FMerge_TextBox, _
+                                  ByRef txtDescription As FMerge_TextBox, ByRef cboTemplate As FMerge_LookUp, _
+                                  ByRef cboNTFSConversion As FMerge_LookUp, ByRef dgvDetail As FMerge_DataGridViewEntry, _
                                   ByRef sFormName As String) As Boolean
         Try
             ' The result starts True, and every failure path below sets it to False.
@@ -691,7 +691,7 @@ Public Class clsMNTFSSubGroupExportExcl
     ''' objects are reused for every call with only their values changed, and the header key is set
     ''' once.
     ''' </summary>
-    Private Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef dgvDetails As DralaNor_DataGridViewEntry) As Boolean
+    Private Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry) As Boolean
         Try
             gf_SaveRecord = True
             Dim sSQL As String
@@ -733,9 +733,9 @@ Public Class clsMNTFSSubGroupExportExcl
     ''' Fills the header controls, then appends the detail rows to both the grid and dtblResult.
     ''' Both should be empty beforehand, since Rows(iRow) assumes the added block starts at index 0.
     ''' </summary>
-    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef txtNTAJournalRuleCode As DralaNor_TextBox, _
-                                      ByRef txtDescription As DralaNor_TextBox, ByRef cboNTFSConversion As DralaNor_LookUp, _
-                                      ByRef cboTemplate As DralaNor_LookUp, ByRef dgvDetails As DralaNor_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef txtNTAJournalRuleCode As FMerge_TextBox, _
+                                      ByRef txtDescription As FMerge_TextBox, ByRef cboNTFSConversion As FMerge_LookUp, _
+                                      ByRef cboTemplate As FMerge_LookUp, ByRef dgvDetails As FMerge_DataGridViewEntry, _
                                       ByRef dtblResult As DataTable) As Boolean
         Try
             Dim dtsData As New DataSet

@@ -25,7 +25,7 @@ Public Class clsMNTFSTemplatePlan
     End Function
 
 #Region "Generic Function"
-    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.DralaNor_DataGridView_Ext) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext) As Boolean
         Try
 
             Dim sFinSelectSQL As String
@@ -51,7 +51,7 @@ Public Class clsMNTFSTemplatePlan
         End Try
     End Function
 
-    Public Overloads Function gf_IntializeForm(ByRef dgvSelectTemplate As DrateTix.DralaNor_DataGridView, ByRef sFinCode As String, _
+    Public Overloads Function gf_IntializeForm(ByRef dgvSelectTemplate As DrateTix.FMerge_DataGridView, ByRef sFinCode As String, _
                            ByRef chkShowAll As CheckBox, Optional ByRef sType As String = "Initialize") As Boolean
         Try
             Dim objComm As SqlClient.SqlParameter
@@ -158,9 +158,9 @@ Public Class clsMNTFSTemplatePlan
     End Function
 
     Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
-                                ByRef txtTemplatePlanCode As DrateTix.DralaNor_TextBox, _
-                                ByRef txtDescription As DrateTix.DralaNor_TextBox, _
-                                ByRef dgvSelectTemplate As DrateTix.DralaNor_DataGridView, _
+                                ByRef txtTemplatePlanCode As DrateTix.FMerge_TextBox, _
+                                ByRef txtDescription As DrateTix.FMerge_TextBox, _
+                                ByRef dgvSelectTemplate As DrateTix.FMerge_DataGridView, _
                                 ByRef sFinCode As String) As Boolean
         gf_Validate = True
 
@@ -229,7 +229,7 @@ Public Class clsMNTFSTemplatePlan
     End Function
 
     Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
-                                ByRef txtObjext As DrateTix.DralaNor_TextBox, _
+                                ByRef txtObjext As DrateTix.FMerge_TextBox, _
                                 ByRef sFinCode As String, _
                                 ByRef iType As Int16) As Boolean
 
@@ -287,9 +287,9 @@ Public Class clsMNTFSTemplatePlan
     End Function
 
     Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, _
-                                  ByRef txtTemplatePlanCode As DrateTix.DralaNor_TextBox, _
-                                  ByRef txtDescription As DrateTix.DralaNor_TextBox, _
-                                  ByRef dgvSelectTemplate As DrateTix.DralaNor_DataGridView, _
+                                  ByRef txtTemplatePlanCode As DrateTix.FMerge_TextBox, _
+                                  ByRef txtDescription As DrateTix.FMerge_TextBox, _
+                                  ByRef dgvSelectTemplate As DrateTix.FMerge_DataGridView, _
                                   ByRef sFormName As String) As Boolean
         Try
             gf_SaveRecord = True
@@ -387,7 +387,7 @@ Public Class clsMNTFSTemplatePlan
         End Try
     End Function
 
-    Private Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef dgvSelectTemplate As DrateTix.DralaNor_DataGridView) As Boolean
+    Private Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef dgvSelectTemplate As DrateTix.FMerge_DataGridView) As Boolean
         Try
             gf_SaveRecord = True
 
@@ -421,10 +421,10 @@ Public Class clsMNTFSTemplatePlan
     End Function
 
     Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, _
-                                        ByRef txtTemplatePlanCode As DrateTix.DralaNor_TextBox, _
+                                        ByRef txtTemplatePlanCode As DrateTix.FMerge_TextBox, _
                                         ByRef chkShowAll As CheckBox, _
-                                        ByRef txtDescription As DrateTix.DralaNor_TextBox, _
-                                        ByRef dgvSelectTemplate As DrateTix.DralaNor_DataGridView) As Boolean
+                                        ByRef txtDescription As DrateTix.FMerge_TextBox, _
+                                        ByRef dgvSelectTemplate As DrateTix.FMerge_DataGridView) As Boolean
 
         Try
             Dim sSQL As String

@@ -372,7 +372,7 @@ Public Class clsMNotesMainCategory
             spAlternateText.Value = txtAlternateText.Text
             ' The type is stored by its key column, not by the description shown in the
             ' lookup.
-            spTypeCode.Value = cboType.get_Text("Fin_Notes_CategoryType_Code")
+            spTypeCode.Value = cboType.Text("Fin_Notes_CategoryType_Code")
             spHideRptColumn.Value = chkHideRptColumn.Checked
             spLoginID.Value = clsData.LoginId
 

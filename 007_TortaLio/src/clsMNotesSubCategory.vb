@@ -38,7 +38,7 @@ Public Class clsMNotesSubCategory
     ''' Fills the summary grid with the group's sub-categories joined to their main category,
     ''' and points the main-category lookup at the same group.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.DralaNor_DataGridView_Ext, ByRef cboMainCategory As DrateTix.DralaNor_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef cboMainCategory As DrateTix.FMerge_LookUp) As Boolean
         Dim dstSourceData As DataSet
         Dim strQuerry As String
 
@@ -100,10 +100,10 @@ Public Class clsMNotesSubCategory
     ''' only one error marker is shown at a time: blanks, then spacing, then duplicates in the
     ''' database. sFinSubCategoryCode is empty for a new record.
     ''' </summary>
-    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtSubCategoryCode As DrateTix.DralaNor_TextBox, _
-                                 ByRef txtDescription As DrateTix.DralaNor_TextBox, ByRef chkEdit As CheckBox, _
-                                 ByRef txtAlternateText As DrateTix.DralaNor_TextBox, _
-                                 ByRef cboMainCategory As DrateTix.DralaNor_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtSubCategoryCode As DrateTix.FMerge_TextBox, _
+                                 ByRef txtDescription As DrateTix.FMerge_TextBox, ByRef chkEdit As CheckBox, _
+                                 ByRef txtAlternateText As DrateTix.FMerge_TextBox, _
+                                 ByRef cboMainCategory As DrateTix.FMerge_LookUp, _
                                  ByRef sFinSubCategoryCode As String) As Boolean
         Dim strText, strFirstChar, strLastChar As String
 
@@ -209,7 +209,7 @@ Public Class clsMNotesSubCategory
     ''' SQL text.
     ''' </summary>
     Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef iType As Integer, _
-                             ByRef txtValidatedObj As DrateTix.DralaNor_TextBox, _
+                             ByRef txtValidatedObj As DrateTix.FMerge_TextBox, _
                              ByRef sFinCode As String) As Boolean
         Dim sSql As String
         Dim dstValidate As DataSet
@@ -332,10 +332,10 @@ Public Class clsMNotesSubCategory
     ''' Inserts when sFinCode is empty and updates otherwise. The same parameter set is used for
     ''' both, except the output parameter, which only the insert receives.
     ''' </summary>
-    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef txtSubCategoryCode As DrateTix.DralaNor_TextBox, _
-                                  ByRef txtDescription As DrateTix.DralaNor_TextBox, ByRef chkEdit As CheckBox, _
-                                  ByRef txtAlternateText As DrateTix.DralaNor_TextBox, _
-                                  ByRef cboMainCategory As DrateTix.DralaNor_LookUp, _
+    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef txtSubCategoryCode As DrateTix.FMerge_TextBox, _
+                                  ByRef txtDescription As DrateTix.FMerge_TextBox, ByRef chkEdit As CheckBox, _
+                                  ByRef txtAlternateText As DrateTix.FMerge_TextBox, _
+                                  ByRef cboMainCategory As DrateTix.FMerge_LookUp, _
                                   ByRef chkHideRptColumn As CheckBox, ByRef sFormName As String) As Boolean
         Dim sqlParam_Fin_SubCategoryCode As SqlParameter
         Dim sqlParam_GroupCode As SqlParameter
@@ -495,11 +495,11 @@ Public Class clsMNotesSubCategory
     ''' as they were and the result is still True.
     ''' </summary>
     Public Overloads Function gf_RetrieveRecord(ByRef sFinSubCategoryCode As String, _
-                                      ByRef txtSubCategoryCode As DrateTix.DralaNor_TextBox, _
-                                      ByRef txtDescription As DrateTix.DralaNor_TextBox, _
+                                      ByRef txtSubCategoryCode As DrateTix.FMerge_TextBox, _
+                                      ByRef txtDescription As DrateTix.FMerge_TextBox, _
                                       ByRef chkEdit As CheckBox, _
-                                      ByRef txtAlternateText As DrateTix.DralaNor_TextBox, _
-                                      ByRef cboMainCategory As DrateTix.DralaNor_LookUp, _
+                                      ByRef txtAlternateText As DrateTix.FMerge_TextBox, _
+                                      ByRef cboMainCategory As DrateTix.FMerge_LookUp, _
                                       ByRef chkHideRptColumn As CheckBox) As Boolean
         Dim sqlCommand As String
         Dim dstRetrieve As New DataSet

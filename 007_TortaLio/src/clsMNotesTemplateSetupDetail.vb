@@ -1013,7 +1013,7 @@ Public Class clsMNotesTemplateSetupDetail
                 GoTo exitHere
             End If
 
-            Dim strType As String = IsDBStrNull(cboType.get_Text("ParameterID"))
+            Dim strType As String = IsDBStrNull(cboType.Text("ParameterID"))
 
             ' Text and HiddenText need no decimal place setting; every other type must have one.
             If Not (strType = "Text") Then
@@ -1143,7 +1143,7 @@ Public Class clsMNotesTemplateSetupDetail
                             End If
                         Next
                     End If
-                    Dim strValuesSetting As String = cboValuesSetting.get_Text("ParameterID")
+                    Dim strValuesSetting As String = cboValuesSetting.Text("ParameterID")
                     Dim strError As String = "You are not allowed to change Decimal Place Setting. All cells within same Main Category/Transaction must have same Decimal Place setting. You may export NTFS Template design to Excel to change Decimal Place for multiple cells."
                     ' The scan stops at the first cell with a saved row. If that row's setting is
                     ' empty, nothing is imposed and any choice passes.
@@ -1570,15 +1570,15 @@ exitHere:
                                     drNew("Fin_Notes_SubCategory_Code") = sParentColumnCode
                                     drNew("Fin_Notes_SubTranx_Code") = sParentRowCode
                                     drNew("Fin_Notes_Section_Code") = sParentFinNotesSectionCode
-                                    drNew("ExtraType") = cboType.get_Text("ParameterID")
+                                    drNew("ExtraType") = cboType.Text("ParameterID")
                                     iLine = iLine + 1
                                     drNew("RowIndex") = iLine
                                     drNew("FromRange") = .Rows(iIndex).Cells("RangeFrom").Value
                                     drNew("FromCOACode") = .Rows(iIndex).Cells("RangeFrom").Tag
                                     drNew("ToRange") = .Rows(iIndex).Cells("RangeTo").Value
                                     drNew("ToCOACode") = .Rows(iIndex).Cells("RangeTo").Tag
-                                    drNew("ForwardOption") = cboForwardOption.get_Text("ParameterID")
-                                    drNew("UserInputSetting") = cboValuesSetting.get_Text("ParameterID")
+                                    drNew("ForwardOption") = cboForwardOption.Text("ParameterID")
+                                    drNew("UserInputSetting") = cboValuesSetting.Text("ParameterID")
                                     If chkIsSectionAcc.Checked = True Then
                                         drNew("IsSectionAcc") = "Yes"
                                     Else
@@ -1591,8 +1591,8 @@ exitHere:
                                     End If
                                     ' An empty nature defaults to "+". The Values and forex blocks
                                     ' do the same.
-                                    If Not IsDBStrNull(cboNature.get_Text("ParameterID")) = "" Then
-                                        drNew("Nature") = cboNature.get_Text("ParameterID")
+                                    If Not IsDBStrNull(cboNature.Text("ParameterID")) = "" Then
+                                        drNew("Nature") = cboNature.Text("ParameterID")
                                     Else
                                         drNew("Nature") = "+"
                                     End If
@@ -1634,7 +1634,7 @@ exitHere:
                     dr = objReturn.Select("Fin_Notes_SubCategory_Code = '" & sParentColumnCode & "' AND " & _
                                           "Fin_Notes_SubTranx_Code <> '" & sParentRowCode & "' AND " & _
                                           "Fin_Notes_Section_Code='" & sParentFinNotesSectionCode & "' AND " & _
-                                           "ExtraType='" & cboType.get_Text("ParameterID") & "' AND " & _
+                                           "ExtraType='" & cboType.Text("ParameterID") & "' AND " & _
                                            "SameAsSectionAcc = 'Yes'")
 
                     If dr.Length > 0 Then
@@ -1680,7 +1680,7 @@ exitHere:
                                                 drNew("Fin_Notes_SubCategory_Code") = sParentColumnCode
                                                 drNew("Fin_Notes_SubTranx_Code") = strSubTranxCode
                                                 drNew("Fin_Notes_Section_Code") = .Rows(i).Item("Fin_Notes_Section_Code")
-                                                drNew("ExtraType") = cboType.get_Text("ParameterID")
+                                                drNew("ExtraType") = cboType.Text("ParameterID")
                                                 iLine2 = iLine2 + 1
                                                 ' Numbering restarts at 1 for each copied cell.
                                                 drNew("RowIndex") = iLine2
@@ -1727,9 +1727,9 @@ exitHere:
                                     drNew = objReturn2.NewRow()
                                     drNew("Fin_Notes_SubCategory_Code") = sParentColumnCode
                                     drNew("Fin_Notes_SubTranx_Code") = sParentRowCode
-                                    drNew("ExtraType") = cboType.get_Text("ParameterID")
+                                    drNew("ExtraType") = cboType.Text("ParameterID")
                                     drNew("Nature") = ""
-                                    drNew("UserInputSetting") = cboValuesSetting.get_Text("ParameterID")
+                                    drNew("UserInputSetting") = cboValuesSetting.Text("ParameterID")
                                     If chkValidatedZero.Checked = True Then
                                         drNew("ValidatedZero") = "Yes"
                                     Else
@@ -1776,9 +1776,9 @@ exitHere:
                                     drNew = objReturn2.NewRow()
                                     drNew("Fin_Notes_SubCategory_Code") = sParentColumnCode
                                     drNew("Fin_Notes_SubTranx_Code") = sParentRowCode
-                                    drNew("ExtraType") = cboType.get_Text("ParameterID")
+                                    drNew("ExtraType") = cboType.Text("ParameterID")
                                     drNew("Nature") = ""
-                                    drNew("UserInputSetting") = cboValuesSetting.get_Text("ParameterID")
+                                    drNew("UserInputSetting") = cboValuesSetting.Text("ParameterID")
                                     If chkValidatedZero2.Checked = True Then
                                         drNew("ValidatedZero") = "Yes"
                                     Else
@@ -1821,13 +1821,13 @@ exitHere:
                                     drNew = objReturn2.NewRow()
                                     drNew("Fin_Notes_SubCategory_Code") = sParentColumnCode
                                     drNew("Fin_Notes_SubTranx_Code") = sParentRowCode
-                                    drNew("ExtraType") = cboType.get_Text("ParameterID")
-                                    If Not (IsDBStrNull(cboNature.get_Text("ParameterID")) = "") Then
-                                        drNew("Nature") = cboNature.get_Text("ParameterID")
+                                    drNew("ExtraType") = cboType.Text("ParameterID")
+                                    If Not (IsDBStrNull(cboNature.Text("ParameterID")) = "") Then
+                                        drNew("Nature") = cboNature.Text("ParameterID")
                                     Else
                                         drNew("Nature") = "+"
                                     End If
-                                    drNew("UserInputSetting") = cboValuesSetting.get_Text("ParameterID")
+                                    drNew("UserInputSetting") = cboValuesSetting.Text("ParameterID")
                                     drNew("ValidatedZero") = ""
                                     drNew("Fin_Other_ColumnCode") = .Rows(iIndex).Cells("SubCat").Tag
                                     drNew("Fin_Other_Column") = .Rows(iIndex).Cells("SubCat").Value
@@ -1857,13 +1857,13 @@ exitHere:
                                     drNew = objReturn2.NewRow()
                                     drNew("Fin_Notes_SubCategory_Code") = sParentColumnCode
                                     drNew("Fin_Notes_SubTranx_Code") = sParentRowCode
-                                    drNew("ExtraType") = cboType.get_Text("ParameterID")
-                                    If Not (IsDBStrNull(cboNature.get_Text("ParameterID")) = "") Then
-                                        drNew("Nature") = cboNature.get_Text("ParameterID")
+                                    drNew("ExtraType") = cboType.Text("ParameterID")
+                                    If Not (IsDBStrNull(cboNature.Text("ParameterID")) = "") Then
+                                        drNew("Nature") = cboNature.Text("ParameterID")
                                     Else
                                         drNew("Nature") = "+"
                                     End If
-                                    drNew("UserInputSetting") = cboValuesSetting.get_Text("ParameterID")
+                                    drNew("UserInputSetting") = cboValuesSetting.Text("ParameterID")
                                     drNew("ValidatedZero") = ""
                                     drNew("Fin_Other_ColumnCode") = sParentColumnCode
                                     ' Forex2 links keep this column and store the ticked sub
@@ -1884,7 +1884,7 @@ exitHere:
 
             End If
 
-            strType = IsDBStrNull(cboType.get_Text("ParameterID"))
+            strType = IsDBStrNull(cboType.Text("ParameterID"))
 
             ' Values1 and Values3 store one row with RowIndex 1 and no range.
             If strType = "Values1" Or strType = "Values3" Then
@@ -1893,18 +1893,18 @@ exitHere:
                     drNew("Fin_Notes_SubCategory_Code") = sParentColumnCode
                     drNew("Fin_Notes_SubTranx_Code") = sParentRowCode
                     drNew("Fin_Notes_Section_Code") = sParentFinNotesSectionCode
-                    drNew("ExtraType") = cboType.get_Text("ParameterID")
+                    drNew("ExtraType") = cboType.Text("ParameterID")
                     drNew("RowIndex") = 1
                     drNew("FromRange") = ""
                     drNew("FromCOACode") = ""
                     drNew("ToRange") = ""
                     drNew("ToCOACode") = ""
                     drNew("ForwardOption") = ""
-                    drNew("UserInputSetting") = cboValuesSetting.get_Text("ParameterID")
+                    drNew("UserInputSetting") = cboValuesSetting.Text("ParameterID")
                     drNew("IsSectionAcc") = ""
                     drNew("SameAsSectionAcc") = ""
-                    If Not IsDBStrNull(cboNature.get_Text("ParameterID")) = "" Then
-                        drNew("Nature") = cboNature.get_Text("ParameterID")
+                    If Not IsDBStrNull(cboNature.Text("ParameterID")) = "" Then
+                        drNew("Nature") = cboNature.Text("ParameterID")
                     Else
                         drNew("Nature") = "+"
                     End If
@@ -1967,11 +1967,11 @@ exitHere:
             dRow2("ToRange") = ""
             dRow2("ToCOACode") = ""
             dRow2("ForwardOption") = ""
-            dRow2("UserInputSetting") = cboValuesSetting.get_Text("ParameterID")
+            dRow2("UserInputSetting") = cboValuesSetting.Text("ParameterID")
             dRow2("IsSectionAcc") = ""
             dRow2("SameAsSectionAcc") = ""
-            If Not IsDBStrNull(cboNature.get_Text("ParameterID")) = "" Then
-                dRow2("Nature") = cboNature.get_Text("ParameterID")
+            If Not IsDBStrNull(cboNature.Text("ParameterID")) = "" Then
+                dRow2("Nature") = cboNature.Text("ParameterID")
             Else
                 dRow2("Nature") = "+"
             End If

@@ -43,8 +43,8 @@ Public Class clsTrxNTFSV2GrpJrEntry
     ''' filtered to the current period, sets up the group and period lookups, and shows the next
     ''' journal number without advancing it (False).
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DralaNor_DataGridView_Ext, ByRef dgvDetails As DralaNor_DataGridViewEntry, _
-                                     ByRef cboGroup As DralaNor_LookUp, ByRef txtJournalNo As DralaNor_TextBox, ByRef lblPeriod As Label, ByRef cboPeriod As DralaNor_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridView_Ext, ByRef dgvDetails As FMerge_DataGridViewEntry, _
+                                     ByRef cboGroup As FMerge_LookUp, ByRef txtJournalNo As FMerge_TextBox, ByRef lblPeriod As Label, ByRef cboPeriod As FMerge_LookUp) As Boolean
 
         Dim sSQLMonthlyAccount As String
         Dim dsMonthlyAccount As DataSet
@@ -131,7 +131,7 @@ Public Class clsTrxNTFSV2GrpJrEntry
     ''' transaction, 3 hidden Row_Values, 4 amount. gf_DatagridLookupColumn and gf_GetChartOfAccDesc
     ''' switch on these numbers. Lookup cells keep the display text in Value and the code in Tag.
     ''' </summary>
-    Public Function gf_Initializeform(ByRef dgvDetails As DralaNor_DataGridViewEntry) As Boolean
+    Public Function gf_Initializeform(ByRef dgvDetails As FMerge_DataGridViewEntry) As Boolean
         Try
 
             ' ===================================================
@@ -141,7 +141,7 @@ Public Class clsTrxNTFSV2GrpJrEntry
                 .Rows.Clear()
                 .Columns.Clear()
 
-                .Columns.Insert(0, New DralaNor_DataGridViewEntry.LookupColumn())
+                .Columns.Insert(0, New FMerge_DataGridViewEntry.LookupColumn())
                 .Columns(0).HeaderText = "NTFS Template"
                 .Columns(0).Name = "Fin_Notes_Code"
                 .Columns(0).Tag = "Fin_Notes_Code"
@@ -150,7 +150,7 @@ Public Class clsTrxNTFSV2GrpJrEntry
                 ' Sub Transaction" gives 20 × 15 = 300, and "Amount" gives 6 × 16 = 96.
                 .Columns(0).Width = Len(.Columns(0).HeaderText) * 38
 
-                .Columns.Insert(1, New DralaNor_DataGridViewEntry.LookupColumn())
+                .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn())
                 .Columns(1).HeaderText = "NTFS Sub Category"
                 .Columns(1).Name = "Fin_Notes_SubCategory_Code"
                 .Columns(1).Tag = "Fin_Notes_SubCategory_Code"
@@ -161,7 +161,7 @@ Public Class clsTrxNTFSV2GrpJrEntry
                 .Columns(1).ReadOnly = True
                 .Columns(1).DefaultCellStyle.BackColor = Color.Beige
 
-                .Columns.Insert(2, New DralaNor_DataGridViewEntry.LookupColumn())
+                .Columns.Insert(2, New FMerge_DataGridViewEntry.LookupColumn())
                 .Columns(2).HeaderText = "NTFS Sub Transaction"
                 .Columns(2).Name = "Fin_Notes_SubTranx_Code"
                 .Columns(2).Tag = "Fin_Notes_SubTranx_Code"
@@ -175,7 +175,7 @@ Public Class clsTrxNTFSV2GrpJrEntry
                 .Columns(3).Tag = "Row_Values"
                 .Columns(3).Visible = False
 
-                .Columns.Insert(4, New DralaNor_DataGridViewEntry.DralaNor_NumberBox())
+                .Columns.Insert(4, New FMerge_DataGridViewEntry.FMerge_NumberBox())
                 .Columns(4).HeaderText = "Amount"
                 .Columns(4).Name = "Total"
                 .Columns(4).Width = Len(.Columns(4).HeaderText) * 16
@@ -190,7 +190,7 @@ Public Class clsTrxNTFSV2GrpJrEntry
         End Try
     End Function
 
-    Private Overloads Function gf_IntializeForm(ByRef cboGroup As DralaNor_LookUp, ByRef lblPeriod As Label, ByRef cboPeriod As DralaNor_LookUp) As Boolean
+    Private Overloads Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboPeriod As FMerge_LookUp) As Boolean
 
         Try
             ' The year type is kept in the public field and shown in the period label.
@@ -229,7 +229,7 @@ Public Class clsTrxNTFSV2GrpJrEntry
         End Try
     End Function
 
-    Public Sub gf_DatagridLookupColumn(ByRef dgvDetails As DralaNor_DataGridViewEntry, ByRef iClickColumn As Integer, ByRef sFin_Notes_Code As String, _
+    Public Sub gf_DatagridLookupColumn(ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef iClickColumn As Integer, ByRef sFin_Notes_Code As String, _
                                         ByRef sFin_Notes_SubCategory_Code As String, ByRef sFinCode As String, ByRef sFin_Notes_SubTranx_Code As String, _
                                         ByRef sRow_Values As String)
 
@@ -371,7 +371,7 @@ Public Class clsTrxNTFSV2GrpJrEntry
 
     End Sub
 
-    Public Sub gf_DatagridAmtFormat(ByRef dgvDetails As DralaNor_DataGridViewEntry, ByRef iClickColumn As Integer, ByRef iRowIndex As Integer, ByRef sFin_Notes_Code As String, _
+    Public Sub gf_DatagridAmtFormat(ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef iClickColumn As Integer, ByRef iRowIndex As Integer, ByRef sFin_Notes_Code As String, _
                                         ByRef sFin_Notes_SubCategory_Code As String, ByRef sFinCode As String, ByRef sFin_Notes_SubTranx_Code As String, _
                                         ByRef sRow_Values As String)
 
@@ -448,7 +448,7 @@ Public Class clsTrxNTFSV2GrpJrEntry
     ''' It works on column indexes 0 to 3, so it depends on the column order set in
     ''' gf_Initializeform.
     ''' </summary>
-    Public Sub gf_GetChartOfAccDesc(ByRef dgvDetails As DralaNor_DataGridViewEntry, ByRef iCol As Integer, ByRef iRow As Integer)
+    Public Sub gf_GetChartOfAccDesc(ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef iCol As Integer, ByRef iRow As Integer)
 
         Dim sSql As String
         Dim iLoop As Integer
@@ -516,8 +516,8 @@ Public Class clsTrxNTFSV2GrpJrEntry
     ''' rows are all checked first, with errors counted, so every invalid cell is marked before
     ''' returning.
     ''' </summary>
-    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtJournalNo As DralaNor_TextBox, ByRef sFinCode As String, ByRef cboGroup As DralaNor_LookUp, ByRef cboPeriod As DralaNor_LookUp, _
-                                ByRef dgvDetails As DralaNor_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtJournalNo As FMerge_TextBox, ByRef sFinCode As String, ByRef cboGroup As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, _
+                                ByRef dgvDetails As FMerge_DataGridViewEntry) As Boolean
 
         Dim iErrCount As Integer
         Dim iRow As Integer
@@ -698,7 +698,7 @@ Public Class clsTrxNTFSV2GrpJrEntry
     ''' this group's journal and refuses it when that year is locked. If no stored row is found,
     ''' period code "0" is passed to the lock check.
     ''' </summary>
-    Public Function gf_ValidateRecord(ByRef ErrorProvider As ErrorProvider, ByRef sFinCode As String, ByRef bIsDelete As Boolean, ByRef cboPeriod As DralaNor_LookUp) As Boolean
+    Public Function gf_ValidateRecord(ByRef ErrorProvider As ErrorProvider, ByRef sFinCode As String, ByRef bIsDelete As Boolean, ByRef cboPeriod As FMerge_LookUp) As Boolean
 
         Dim sPeriodCode As String
         Dim dsCheck As DataSet
@@ -749,9 +749,9 @@ Public Class clsTrxNTFSV2GrpJrEntry
         End Try
     End Function
 
-    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef cboGroup As DralaNor_LookUp, ByRef cboPeriod As DralaNor_LookUp, _
-                                 ByRef txtRemarks As DralaNor_TextBox, ByRef txtJournalNo As DralaNor_TextBox, _
-                                 ByRef dgvDetails As DralaNor_DataGridViewEntry, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef cboGroup As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, _
+                                 ByRef txtRemarks As FMerge_TextBox, ByRef txtJournalNo As FMerge_TextBox, _
+                                 ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef sFormName As String) As Boolean
 
 
         Dim cmdGrpAccGrpInsert As SqlParameter
@@ -920,7 +920,7 @@ Public Class clsTrxNTFSV2GrpJrEntry
     ''' Inserts one detail row for each grid row that has a template. It returns False after
     ''' reporting any exception, and the caller then rolls back the transaction.
     ''' </summary>
-    Private Function pf_SaveDetail(ByRef sFinCode As String, ByRef dgvDetails As DralaNor_DataGridViewEntry) As Boolean
+    Private Function pf_SaveDetail(ByRef sFinCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry) As Boolean
 
         Dim cmdFin_NotesV2_GrpJrCodeInsert As SqlParameter
         Dim cmdFin_Notes_CodeInsert As SqlParameter
@@ -1117,9 +1117,9 @@ Public Class clsTrxNTFSV2GrpJrEntry
     ''' The lookups are set up before ReturnID selects the stored group and period. The grid is
     ''' rebuilt empty before the detail rows are loaded.
     ''' </summary>
-    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef cboGroup As DralaNor_LookUp, ByRef lblPeriod As Label, ByRef cboPeriod As DralaNor_LookUp, _
-                                        ByRef txtRemarks As DralaNor_TextBox, ByRef txtJournalNo As DralaNor_TextBox, _
-                                        ByRef dgvDetails As DralaNor_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef cboGroup As FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboPeriod As FMerge_LookUp, _
+                                        ByRef txtRemarks As FMerge_TextBox, ByRef txtJournalNo As FMerge_TextBox, _
+                                        ByRef dgvDetails As FMerge_DataGridViewEntry) As Boolean
 
 
         Dim cmdFin_GrpJrCode As SqlParameter
@@ -1191,7 +1191,7 @@ Public Class clsTrxNTFSV2GrpJrEntry
     ''' Rows are added in one call and filled from index 0, so the grid is expected to be empty
     ''' beforehand; gf_RetrieveRecord clears it through gf_Initializeform.
     ''' </summary>
-    Public Sub gs_RetrieveRecordDetail(ByRef lDataSet As DataSet, ByRef dgvDetails As DralaNor_DataGridViewEntry)
+    Public Sub gs_RetrieveRecordDetail(ByRef lDataSet As DataSet, ByRef dgvDetails As FMerge_DataGridViewEntry)
         Dim drDetails As DataRow
 
         Dim drDGVRow As DataGridViewRow
@@ -1253,8 +1253,8 @@ Public Class clsTrxNTFSV2GrpJrEntry
     ''' Loads a saved journal template into the grid and the remarks box. It returns False when the
     ''' template header is not found, and in that case the grid is left untouched.
     ''' </summary>
-    Public Overloads Function gf_RetrieveRecord(ByRef sFinTemplateCode As String, ByRef cboInvestingCo As DralaNor_LookUp, ByRef dgDetailEntry As DralaNor_DataGridViewEntry, _
-                                        ByRef txtRemarks As DralaNor_TextBox) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinTemplateCode As String, ByRef cboInvestingCo As FMerge_LookUp, ByRef dgDetailEntry As FMerge_DataGridViewEntry, _
+                                        ByRef txtRemarks As FMerge_TextBox) As Boolean
         Dim cmdFin_Template_Code As SqlParameter
 
         Dim dsMasterRetrieve As DataSet

@@ -37,7 +37,7 @@ Public Class clsTrxNTFSV2SubGroupExport
 
     End Function
 
-    Function gf_IntializeForm(ByRef cboGroup As DrateTix.DralaNor_LookUp, ByRef cboPeriod As DrateTix.DralaNor_LookUp, ByRef lblPeriod As Label, ByRef cboTemplate As DrateTix.DralaNor_LookUp, ByRef chkTemplatePlan As CheckBox) As Boolean
+    Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef chkTemplatePlan As CheckBox) As Boolean
         Try
             pgTransactionYearType = TransactionYearType
 
@@ -59,7 +59,7 @@ Public Class clsTrxNTFSV2SubGroupExport
         End Try
     End Function
 
-    Function gf_IntializeForm(ByRef cboTemplate As DrateTix.DralaNor_LookUp, ByRef chkTemplatePlan As CheckBox) As Boolean
+    Function gf_IntializeForm(ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef chkTemplatePlan As CheckBox) As Boolean
         Try
             With cboTemplate
                 .ConnectionString = strConnection
@@ -77,7 +77,7 @@ Public Class clsTrxNTFSV2SubGroupExport
         End Try
     End Function
 
-    Function gf_IntializeConversionRule(ByRef cboConversionRule As DrateTix.DralaNor_LookUp) As Boolean
+    Function gf_IntializeConversionRule(ByRef cboConversionRule As DrateTix.FMerge_LookUp) As Boolean
         Try
             With cboConversionRule
                 .ConnectionString = strConnection
@@ -110,11 +110,11 @@ Public Class clsTrxNTFSV2SubGroupExport
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As DrateTix.DralaNor_LookUp, _
-                                ByRef cboGroup As DrateTix.DralaNor_LookUp, ByRef txtDefaultLoc As DrateTix.DralaNor_TextBox, _
-                                ByRef chkDefaultName As CheckBox, ByRef txtFileName As DrateTix.DralaNor_TextBox, _
-                                ByRef chkAllTemplate As CheckBox, ByRef cboTemplate As DrateTix.DralaNor_LookUp, _
-                                ByRef cboConversionRule As DrateTix.DralaNor_LookUp) As Boolean
+    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
+                                ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, _
+                                ByRef chkDefaultName As CheckBox, ByRef txtFileName As DrateTix.FMerge_TextBox, _
+                                ByRef chkAllTemplate As CheckBox, ByRef cboTemplate As DrateTix.FMerge_LookUp, _
+                                ByRef cboConversionRule As DrateTix.FMerge_LookUp) As Boolean
         Try
             gf_Validate = True
             ErrorProvider.Clear()
@@ -300,7 +300,7 @@ Public Class clsTrxNTFSV2SubGroupExport
 
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As DrateTix.DralaNor_TextBox) As Boolean
+    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox) As Boolean
         Try
             gf_Validate = True
             ErrorProvider.Clear()
@@ -359,9 +359,9 @@ Public Class clsTrxNTFSV2SubGroupExport
         End Try
     End Sub
 
-    Public Function gf_ExportTemplate(ByRef cboPeriod As DrateTix.DralaNor_LookUp, ByRef cboGroup As DrateTix.DralaNor_LookUp, ByRef txtDefaultLoc As DrateTix.DralaNor_TextBox, _
-                                      ByRef txtFileName As DrateTix.DralaNor_TextBox, ByRef chkDefaultName As CheckBox, ByRef chkAllTemplate As CheckBox, _
-                                      ByRef chkTemplatePlan As CheckBox, ByRef cboTemplate As DrateTix.DralaNor_LookUp, ByRef cboConversionRule As DrateTix.DralaNor_LookUp, _
+    Public Function gf_ExportTemplate(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, _
+                                      ByRef txtFileName As DrateTix.FMerge_TextBox, ByRef chkDefaultName As CheckBox, ByRef chkAllTemplate As CheckBox, _
+                                      ByRef chkTemplatePlan As CheckBox, ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef cboConversionRule As DrateTix.FMerge_LookUp, _
                                       ByRef sFormName As String) As Boolean
 
         Dim ExcelApp As New Excel.Application
@@ -520,8 +520,8 @@ Public Class clsTrxNTFSV2SubGroupExport
         End Try
     End Function
 
-    Private Function gf_InitializeExcel(ByRef chkAllTemplate As CheckBox, ByRef chkTemplatePlan As CheckBox, ByRef cboTemplate As DrateTix.DralaNor_LookUp, _
-                                        ByRef cboPeriod As DrateTix.DralaNor_LookUp, ByRef cboGroup As DrateTix.DralaNor_LookUp, ByRef cboConversionRule As DrateTix.DralaNor_LookUp) As Boolean
+    Private Function gf_InitializeExcel(ByRef chkAllTemplate As CheckBox, ByRef chkTemplatePlan As CheckBox, ByRef cboTemplate As DrateTix.FMerge_LookUp, _
+                                        ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboConversionRule As DrateTix.FMerge_LookUp) As Boolean
         Dim dtExcelNTFSData As DataTable = New DataTable()
         Dim dtExcelNTFSComment As DataTable = New DataTable()
         Dim iCol As Integer

@@ -20,9 +20,9 @@ Partial Public Class clsWNTFSTemplateSetup : Inherits clsData
   ''' matches dtblNotesCell, or when the caller sets blnMustInitializeCriteria. Both paths return
   ''' False, so callers learn of a rebuild through blnMustInitializeCriteria being reset.
   ''' </summary>
-  Public Function gf_InitializeCriteria(ByRef dtblNotesCell As DataTable, ByRef dgvSubCategory As DralaNor_DataGridViewEntry, _
-                                    ByRef dgvSubTranx As DralaNor_DataGridViewEntry, ByRef dtblRowOption As DataTable, _
-                                    ByRef dtblExtra As DataTable, ByRef dtblExtraOther As DataTable, ByRef dgFormula As DralaNor_DataGridViewEntry, ByRef blnMustInitializeCriteria As Boolean, ByRef sHeader As String) As Boolean
+  Public Function gf_InitializeCriteria(ByRef dtblNotesCell As DataTable, ByRef dgvSubCategory As FMerge_DataGridViewEntry, _
+                                    ByRef dgvSubTranx As FMerge_DataGridViewEntry, ByRef dtblRowOption As DataTable, _
+                                    ByRef dtblExtra As DataTable, ByRef dtblExtraOther As DataTable, ByRef dgFormula As FMerge_DataGridViewEntry, ByRef blnMustInitializeCriteria As Boolean, ByRef sHeader As String) As Boolean
     Try
       Dim blnMustInitializeColumn As Boolean = False
       Dim i As Integer
@@ -225,7 +225,7 @@ Partial Public Class clsWNTFSTemplateSetup : Inherits clsData
                   pclsWNTATemplateSetup.splitLastColumnNameString(dgFormula.Columns(dgFormula.Columns.Count - 1).HeaderText, sColHead) 'original for last column insert new
                 End If
 
-                Dim colParameterID As New DralaNor_DataGridViewEntry.DropDownColumn
+                Dim colParameterID As New FMerge_DataGridViewEntry.DropDownColumn
                 colParameterID.HeaderText = sColHead
                 colParameterID.Name = sName
                 colParameterID.Tag = "ParameterID"
@@ -257,7 +257,7 @@ Partial Public Class clsWNTFSTemplateSetup : Inherits clsData
               ' The header rows are locked and their Edit buttons disabled, so only
               ' sub-transaction rows can be edited.
               For i = 0 To 5
-                Dim dgcEditLeft As DralaNor_DataGridViewEntry.DataGridViewDisableButtonCell = dgFormula.Item("Edit", i)
+                Dim dgcEditLeft As FMerge_DataGridViewEntry.DataGridViewDisableButtonCell = dgFormula.Item("Edit", i)
                 dgcEditLeft.Enabled = False
                 dgFormula.Rows(i).ReadOnly = True
               Next

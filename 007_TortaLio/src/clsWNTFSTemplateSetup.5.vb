@@ -15,7 +15,7 @@ Partial Public Class clsWNTFSTemplateSetup
     ''' the table. An untick removes it, unless dtblNotesCell still references it; then
     ''' chkLockUnselect decides between refusing and asking.
     ''' </summary>
-    Public Function gf_Validate_DGVSubCategory(ByRef ErrorProvider As ErrorProvider, ByRef dgvSubCategory As DralaNor_DataGridViewEntry, ByRef iClickRow As Integer, ByRef dtblSubCategory As DataTable, ByRef dtblNotesCell As DataTable, ByRef chkLockUnselect As CheckBox) As Boolean
+    Public Function gf_Validate_DGVSubCategory(ByRef ErrorProvider As ErrorProvider, ByRef dgvSubCategory As FMerge_DataGridViewEntry, ByRef iClickRow As Integer, ByRef dtblSubCategory As DataTable, ByRef dtblNotesCell As DataTable, ByRef chkLockUnselect As CheckBox) As Boolean
 
         Dim i As Integer
         Dim drRow As DataRow
@@ -147,7 +147,7 @@ Partial Public Class clsWNTFSTemplateSetup
     ''' against dtblSubTranx, meaning sub transactions already chosen under this section, not
     ''' against dtblNotesCell.
     ''' </summary>
-    Public Function gf_Validate_DGVSection(ByRef ErrorProvider As ErrorProvider, ByRef dgvSection As DralaNor_DataGridViewEntry, ByRef dgvSubTranx As DralaNor_DataGridViewEntry, ByRef iClickRow As Integer, ByRef dtblSubTranx As DataTable, ByRef chkLockUnselect As CheckBox) As Boolean
+    Public Function gf_Validate_DGVSection(ByRef ErrorProvider As ErrorProvider, ByRef dgvSection As FMerge_DataGridViewEntry, ByRef dgvSubTranx As FMerge_DataGridViewEntry, ByRef iClickRow As Integer, ByRef dtblSubTranx As DataTable, ByRef chkLockUnselect As CheckBox) As Boolean
         Dim i As Integer
         Dim drSub As DataRow()
         Dim dlgResult As DialogResult
@@ -270,7 +270,7 @@ Partial Public Class clsWNTFSTemplateSetup
     ''' Same flow as the sub category check, keyed by Fin_Notes_SubTranx_Code. Call it after the
     ''' Select cell of iClickRow holds its new value.
     ''' </summary>
-    Public Function gf_Validate_DGVSubTranx(ByRef ErrorProvider As ErrorProvider, ByRef dgvSubTranx As DralaNor_DataGridViewEntry, ByRef iClickRow As Integer, ByRef dtblSubTranx As DataTable, ByRef dtblNotesCell As DataTable, ByRef chkLockUnselect As CheckBox) As Boolean
+    Public Function gf_Validate_DGVSubTranx(ByRef ErrorProvider As ErrorProvider, ByRef dgvSubTranx As FMerge_DataGridViewEntry, ByRef iClickRow As Integer, ByRef dtblSubTranx As DataTable, ByRef dtblNotesCell As DataTable, ByRef chkLockUnselect As CheckBox) As Boolean
         Dim i As Integer
         Dim drRow As DataRow
         Dim drSub As DataRow()
@@ -389,7 +389,7 @@ Partial Public Class clsWNTFSTemplateSetup
     ''' Scans both grids for unticked rows that dtblNotesCell still references. Returns True when
     ''' there are none or the user answers Yes. Returns False on No, on Cancel, or on any exception.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvSubCategory As DralaNor_DataGridViewEntry, ByRef dgvSubTranx As DralaNor_DataGridViewEntry, ByRef dtblNotesCell As DataTable) As Boolean
+    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvSubCategory As FMerge_DataGridViewEntry, ByRef dgvSubTranx As FMerge_DataGridViewEntry, ByRef dtblNotesCell As DataTable) As Boolean
         Dim i As Integer
         Dim bReturnValue As Boolean = True
         Try

@@ -17,7 +17,7 @@ Public Class clsW_BatchNotesToAccount
     '			: any value required back to the form.
     '***********************************************************************
     Public Function gf_checkProtectedPassword(ByVal chkProtected As System.Windows.Forms.CheckBox, ByRef bProtected As Boolean, _
-                                             ByVal cboPassword As DrateTix.DralaNor_LookUp, ByRef sPassword As String) As Boolean
+                                             ByVal cboPassword As DrateTix.FMerge_LookUp, ByRef sPassword As String) As Boolean
         Dim dsPassword As DataSet
         Dim sSQL As String
         Dim sPassID As String
@@ -78,7 +78,7 @@ Public Class clsW_BatchNotesToAccount
     ''' Error types 3 to 5 write fixed messages, and type 6 writes the caller's sErrorMsg. A marked
     ''' row returns False. Any other type leaves the Status cell untouched and returns True.
     ''' </summary>
-    Public Function gf_ExcelTemplateValidate(ByRef dgvDetail As DrateTix.DralaNor_DataGridViewEntry, _
+    Public Function gf_ExcelTemplateValidate(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                            ByRef intDgvRow As Integer, _
                                            ByRef intErrorType As Integer, _
                                            Optional ByRef sErrorMsg As String = "") As Boolean
@@ -317,7 +317,7 @@ Public Class clsW_BatchNotesToAccount
     ''' </summary>
     Public Function gf_UnlockWorkbook(ByRef xlWorkBook As Microsoft.Office.Interop.Excel.Workbook, _
                                       ByRef xlApp As Microsoft.Office.Interop.Excel.Application, _
-                                      ByRef dgvDetail As DrateTix.DralaNor_DataGridViewEntry, ByRef intDgvRow As Integer, ByRef cboPassword As DrateTix.DralaNor_LookUp, _
+                                      ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef intDgvRow As Integer, ByRef cboPassword As DrateTix.FMerge_LookUp, _
                                       ByRef bWorkBookLock As Boolean, ByRef chkProtected As System.Windows.Forms.CheckBox, _
                                       ByRef strImportLocation As String, ByRef sFileName As String, ByRef sPassword As String) As Boolean
         Dim sErrorMsg As String
@@ -396,17 +396,17 @@ Public Class clsW_BatchNotesToAccount
     ''' Returns the entity's closing rate for iPrevPeriod. There is no declared return type, so the
     ''' Decimal comes back as Object.
     ''' </summary>
-    Public Function gf_RetrievePrevClosingRate(ByRef dgvDetail As DrateTix.DralaNor_DataGridViewEntry, ByRef sEntity As String, ByRef iPrevPeriod As Integer)
-        Dim stlookup As New DrateTix.DralaNor_LookUp
+    Public Function gf_RetrievePrevClosingRate(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef sEntity As String, ByRef iPrevPeriod As Integer)
+        Dim stlookup As New DrateTix.FMerge_LookUp
         Dim nmCurrencyRate As Decimal
         Dim dsRate As DataSet
         Dim sSql As String
-        Dim stCurrencyCode As DrateTix.DralaNor_TextBox
-        Dim stCurrencyName As DrateTix.DralaNor_TextBox
-        Dim nmClosingRate As New DrateTix.DralaNor_NumberBox
-        Dim nmAvgRate As New DrateTix.DralaNor_NumberBox
-        Dim stCurrencyCodePrev As New DrateTix.DralaNor_TextBox
-        Dim stCurrencyNamePrev As New DrateTix.DralaNor_TextBox
+        Dim stCurrencyCode As DrateTix.FMerge_TextBox
+        Dim stCurrencyName As DrateTix.FMerge_TextBox
+        Dim nmClosingRate As New DrateTix.FMerge_NumberBox
+        Dim nmAvgRate As New DrateTix.FMerge_NumberBox
+        Dim stCurrencyCodePrev As New DrateTix.FMerge_TextBox
+        Dim stCurrencyNamePrev As New DrateTix.FMerge_TextBox
 
         ' The lookup lists the current group's entities by description. It is also handed to
         ' gf_RetrieveCurrency as the fallback source.
@@ -459,7 +459,7 @@ Public Class clsW_BatchNotesToAccount
     ''' Asks the database for the fiscal period before the one selected in cboPeriod. There is no
     ''' declared return type, so the result comes back as Object.
     ''' </summary>
-    Public Function gf_RetrievePrevPeriod(ByRef cboPeriod As DrateTix.DralaNor_LookUp)
+    Public Function gf_RetrievePrevPeriod(ByRef cboPeriod As DrateTix.FMerge_LookUp)
         Dim iPrevPeriod As Integer
         Dim dsPrevPeriod As New DataSet
         Dim pmGroupCode As New SqlParameter("@GroupCode", SqlDbType.Int)

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_BI_ReportingGroup
-    Inherits CyneZo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -162,7 +162,7 @@ Partial Class M_BI_ReportingGroup
         'txtReportingGroupCode
         '
         Me.txtReportingGroupCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtReportingGroupCode.DataType = DrateTix.FMerge_TextBox.intDataType.FreeText
+        Me.txtReportingGroupCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtReportingGroupCode.Location = New System.Drawing.Point(230, 62)
         Me.txtReportingGroupCode.MaxLength = 8
         Me.txtReportingGroupCode.Name = "txtReportingGroupCode"
@@ -183,7 +183,7 @@ Partial Class M_BI_ReportingGroup
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.FreeText
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(230, 87)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -304,7 +304,7 @@ Partial Class M_BI_ReportingGroup
         'txtShortName
         '
         Me.txtShortName.BackColor = System.Drawing.Color.LightYellow
-        Me.txtShortName.DataType = DrateTix.FMerge_TextBox.intDataType.FreeText
+        Me.txtShortName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtShortName.Location = New System.Drawing.Point(230, 113)
         Me.txtShortName.MaxLength = 8
         Me.txtShortName.Name = "txtShortName"

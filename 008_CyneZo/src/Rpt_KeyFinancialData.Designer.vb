@@ -106,7 +106,7 @@ Partial Class Rpt_KeyFinancialData
         Me.cboYearToPeriod.assemblyName = Nothing
         Me.cboYearToPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboYearToPeriod.ConnectionString = Nothing
-        Me.cboYearToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.DecimalField
+        Me.cboYearToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboYearToPeriod.DecimalPoint = 0
         Me.cboYearToPeriod.IncludeField = Nothing
         Me.cboYearToPeriod.IncludeID = False
@@ -115,7 +115,7 @@ Partial Class Rpt_KeyFinancialData
         Me.cboYearToPeriod.MaxLength = Nothing
         Me.cboYearToPeriod.Name = "cboYearToPeriod"
         Me.cboYearToPeriod.OrderBy = Nothing
-        Me.cboYearToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Period
+        Me.cboYearToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboYearToPeriod.ReturnValue = Nothing
         Me.cboYearToPeriod.RowsPerPage = 0
         Me.cboYearToPeriod.SetQuerry = Nothing
@@ -328,7 +328,7 @@ Partial Class Rpt_KeyFinancialData
         Me.cboToPeriod.assemblyName = Nothing
         Me.cboToPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboToPeriod.ConnectionString = Nothing
-        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.DecimalField
+        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToPeriod.DecimalPoint = 0
         Me.cboToPeriod.IncludeField = Nothing
         Me.cboToPeriod.IncludeID = False
@@ -337,7 +337,7 @@ Partial Class Rpt_KeyFinancialData
         Me.cboToPeriod.MaxLength = Nothing
         Me.cboToPeriod.Name = "cboToPeriod"
         Me.cboToPeriod.OrderBy = Nothing
-        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Period
+        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToPeriod.ReturnValue = Nothing
         Me.cboToPeriod.RowsPerPage = 0
         Me.cboToPeriod.SetQuerry = Nothing
@@ -365,7 +365,7 @@ Partial Class Rpt_KeyFinancialData
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.DecimalField
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -374,7 +374,7 @@ Partial Class Rpt_KeyFinancialData
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Period
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -471,7 +471,7 @@ Partial Class Rpt_KeyFinancialData
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.DecimalField
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -480,7 +480,7 @@ Partial Class Rpt_KeyFinancialData
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Main_Entity
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -497,7 +497,7 @@ Partial Class Rpt_KeyFinancialData
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.DecimalField
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -506,7 +506,7 @@ Partial Class Rpt_KeyFinancialData
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Main_Entity
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing

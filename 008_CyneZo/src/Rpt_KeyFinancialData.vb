@@ -331,8 +331,8 @@ Public Class Rpt_KeyFinancialData
     Private Sub rdYearToDate_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdMonthly.CheckedChanged, rdYearToDate.CheckedChanged
         Dim rdButton As RadioButton = CType(sender, System.Windows.Forms.RadioButton)
 
-        cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Period
-        cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Period
+        cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
+        cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
 
         If rdButton.Checked Then
             cboYearToPeriod.Visible = False

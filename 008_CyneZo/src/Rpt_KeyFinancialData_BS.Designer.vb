@@ -20,26 +20,26 @@ Partial Class Rpt_KeyFinancialData_BS
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
-        Me.dgReportList = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.dgReportList = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.lblFormatType = New System.Windows.Forms.Label
         Me.chkCompare = New System.Windows.Forms.CheckBox
         Me.rdAnalysisQuarterly = New System.Windows.Forms.RadioButton
         Me.rdAnalysisYearly = New System.Windows.Forms.RadioButton
         Me.rdYearToDate = New System.Windows.Forms.RadioButton
         Me.lblReportType = New System.Windows.Forms.Label
-        Me.cboEntity = New DrateTix.DralaNor_LookUp
-        Me.cboLevel = New DrateTix.DralaNor_LookUp
+        Me.cboEntity = New DrateTix.FMerge_LookUp
+        Me.cboLevel = New DrateTix.FMerge_LookUp
         Me.lblLevel = New System.Windows.Forms.Label
-        Me.cboGroup = New DrateTix.DralaNor_LookUp
+        Me.cboGroup = New DrateTix.FMerge_LookUp
         Me.lblGroup = New System.Windows.Forms.Label
         Me.chkRemoveZero = New System.Windows.Forms.CheckBox
         Me.chkShowDetail = New System.Windows.Forms.CheckBox
         Me.lblEntity = New System.Windows.Forms.Label
         Me.lblFromPeriod = New System.Windows.Forms.Label
         Me.lblSelectPeriod = New System.Windows.Forms.Label
-        Me.cboFromPeriod = New DrateTix.DralaNor_LookUp
+        Me.cboFromPeriod = New DrateTix.FMerge_LookUp
         Me.rdAnalysisComparison = New System.Windows.Forms.RadioButton
-        Me.chkSaveUponClosing = New DralaNorControl.DralaNor_CheckBoxThm
+        Me.chkSaveUponClosing = New DralaNorControl.FMerge_CheckBoxThm
         Me.lblReportTypeLine = New System.Windows.Forms.Label
         Me.lblFilterOptionLine = New System.Windows.Forms.Label
         Me.lblFormatTypeLine = New System.Windows.Forms.Label
@@ -208,7 +208,7 @@ Partial Class Rpt_KeyFinancialData_BS
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.DralaNor_LookUp.intDataType.TEXT
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = CType(0, Long)
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -217,7 +217,7 @@ Partial Class Rpt_KeyFinancialData_BS
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.NORMAL
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -234,7 +234,7 @@ Partial Class Rpt_KeyFinancialData_BS
         Me.cboLevel.assemblyName = Nothing
         Me.cboLevel.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel.ConnectionString = Nothing
-        Me.cboLevel.DataType = DrateTix.DralaNor_LookUp.intDataType.TEXT
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel.DecimalPoint = CType(0, Long)
         Me.cboLevel.IncludeField = Nothing
         Me.cboLevel.IncludeID = False
@@ -243,7 +243,7 @@ Partial Class Rpt_KeyFinancialData_BS
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.NORMAL
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing
@@ -271,7 +271,7 @@ Partial Class Rpt_KeyFinancialData_BS
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.DralaNor_LookUp.intDataType.TEXT
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = CType(0, Long)
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -280,7 +280,7 @@ Partial Class Rpt_KeyFinancialData_BS
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.NORMAL
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -370,7 +370,7 @@ Partial Class Rpt_KeyFinancialData_BS
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.TEXT
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = CType(0, Long)
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -379,7 +379,7 @@ Partial Class Rpt_KeyFinancialData_BS
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.FINANCIALPERIOD
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -403,7 +403,7 @@ Partial Class Rpt_KeyFinancialData_BS
         '
         Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
         Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
-        Me.chkSaveUponClosing.CheckAlign = DralaNorControl.DralaNor_CheckBoxThm.Align.BottomLeft
+        Me.chkSaveUponClosing.CheckAlign = DralaNorControl.FMerge_CheckBoxThm.Align.BottomLeft
         Me.chkSaveUponClosing.Checked = False
         Me.chkSaveUponClosing.GradientMode = DralaNorControl.LinearGradientMode.Horizontal
         Me.chkSaveUponClosing.LabelText = "[Check Box Description]"
@@ -460,26 +460,26 @@ Partial Class Rpt_KeyFinancialData_BS
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents dgReportList As DrateTix.DralaNor_DataGridViewEntry
+    Friend WithEvents dgReportList As DrateTix.FMerge_DataGridViewEntry
     Friend WithEvents lblFormatType As System.Windows.Forms.Label
     Friend WithEvents chkCompare As System.Windows.Forms.CheckBox
     Friend WithEvents rdAnalysisQuarterly As System.Windows.Forms.RadioButton
     Friend WithEvents rdAnalysisYearly As System.Windows.Forms.RadioButton
     Friend WithEvents rdYearToDate As System.Windows.Forms.RadioButton
     Friend WithEvents lblReportType As System.Windows.Forms.Label
-    Friend WithEvents cboEntity As DrateTix.DralaNor_LookUp
-    Friend WithEvents cboLevel As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents cboLevel As DrateTix.FMerge_LookUp
     Friend WithEvents lblLevel As System.Windows.Forms.Label
-    Friend WithEvents cboGroup As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
     Friend WithEvents lblGroup As System.Windows.Forms.Label
     Friend WithEvents chkRemoveZero As System.Windows.Forms.CheckBox
     Friend WithEvents chkShowDetail As System.Windows.Forms.CheckBox
     Friend WithEvents lblEntity As System.Windows.Forms.Label
     Friend WithEvents lblFromPeriod As System.Windows.Forms.Label
     Friend WithEvents lblSelectPeriod As System.Windows.Forms.Label
-    Friend WithEvents cboFromPeriod As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboFromPeriod As DrateTix.FMerge_LookUp
     Friend WithEvents rdAnalysisComparison As System.Windows.Forms.RadioButton
-    Public WithEvents chkSaveUponClosing As DralaNorControl.DralaNor_CheckBoxThm
+    Public WithEvents chkSaveUponClosing As DralaNorControl.FMerge_CheckBoxThm
     Friend WithEvents lblFormatTypeLine As System.Windows.Forms.Label
     Friend WithEvents lblFilterOptionLine As System.Windows.Forms.Label
     Friend WithEvents lblReportTypeLine As System.Windows.Forms.Label

@@ -19,16 +19,16 @@ Partial Class Rpt_KeyFinancialData_ErrorTrackReconciliation
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.cboEntity = New DrateTix.DralaNor_LookUp
-        Me.cboGroup = New DrateTix.DralaNor_LookUp
+        Me.cboEntity = New DrateTix.FMerge_LookUp
+        Me.cboGroup = New DrateTix.FMerge_LookUp
         Me.lblGroup = New System.Windows.Forms.Label
         Me.lblEntity = New System.Windows.Forms.Label
         Me.lblFromPeriod = New System.Windows.Forms.Label
         Me.lblSelectPeriod = New System.Windows.Forms.Label
-        Me.cboFromPeriod = New DrateTix.DralaNor_LookUp
-        Me.chkSaveUponClosing = New DralaNorControl.DralaNor_CheckBoxThm
+        Me.cboFromPeriod = New DrateTix.FMerge_LookUp
+        Me.chkSaveUponClosing = New DralaNorControl.FMerge_CheckBoxThm
         Me.lblFilterOptionLine = New System.Windows.Forms.Label
-        Me.cboKeyFinancialDataSetup = New DrateTix.DralaNor_LookUp
+        Me.cboKeyFinancialDataSetup = New DrateTix.FMerge_LookUp
         Me.lblKeyFinancialData = New System.Windows.Forms.Label
         Me.chkSelectAll = New System.Windows.Forms.CheckBox
         Me.bpnlBsForm.SuspendLayout()
@@ -80,7 +80,7 @@ Partial Class Rpt_KeyFinancialData_ErrorTrackReconciliation
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.DralaNor_LookUp.intDataType.GeneralText
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -89,7 +89,7 @@ Partial Class Rpt_KeyFinancialData_ErrorTrackReconciliation
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.StoreProcedure
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -106,7 +106,7 @@ Partial Class Rpt_KeyFinancialData_ErrorTrackReconciliation
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.DralaNor_LookUp.intDataType.GeneralText
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -115,7 +115,7 @@ Partial Class Rpt_KeyFinancialData_ErrorTrackReconciliation
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.StoreProcedure
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -177,7 +177,7 @@ Partial Class Rpt_KeyFinancialData_ErrorTrackReconciliation
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.GeneralText
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -186,7 +186,7 @@ Partial Class Rpt_KeyFinancialData_ErrorTrackReconciliation
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.View
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -199,7 +199,7 @@ Partial Class Rpt_KeyFinancialData_ErrorTrackReconciliation
         '
         Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
         Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
-        Me.chkSaveUponClosing.CheckAlign = DralaNorControl.DralaNor_CheckBoxThm.Align.BottomCenter
+        Me.chkSaveUponClosing.CheckAlign = DralaNorControl.FMerge_CheckBoxThm.Align.BottomCenter
         Me.chkSaveUponClosing.Checked = False
         Me.chkSaveUponClosing.GradientMode = DralaNorControl.LinearGradientMode.Horizontal
         Me.chkSaveUponClosing.LabelText = "[Check Box Description]"
@@ -228,7 +228,7 @@ Partial Class Rpt_KeyFinancialData_ErrorTrackReconciliation
         Me.cboKeyFinancialDataSetup.assemblyName = Nothing
         Me.cboKeyFinancialDataSetup.BackColor = System.Drawing.Color.Transparent
         Me.cboKeyFinancialDataSetup.ConnectionString = Nothing
-        Me.cboKeyFinancialDataSetup.DataType = DrateTix.DralaNor_LookUp.intDataType.GeneralText
+        Me.cboKeyFinancialDataSetup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboKeyFinancialDataSetup.DecimalPoint = 0
         Me.cboKeyFinancialDataSetup.IncludeField = Nothing
         Me.cboKeyFinancialDataSetup.IncludeID = False
@@ -237,7 +237,7 @@ Partial Class Rpt_KeyFinancialData_ErrorTrackReconciliation
         Me.cboKeyFinancialDataSetup.MaxLength = Nothing
         Me.cboKeyFinancialDataSetup.Name = "cboKeyFinancialDataSetup"
         Me.cboKeyFinancialDataSetup.OrderBy = Nothing
-        Me.cboKeyFinancialDataSetup.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.StoreProcedure
+        Me.cboKeyFinancialDataSetup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboKeyFinancialDataSetup.ReturnValue = Nothing
         Me.cboKeyFinancialDataSetup.RowsPerPage = 0
         Me.cboKeyFinancialDataSetup.SetQuerry = Nothing
@@ -280,16 +280,16 @@ Partial Class Rpt_KeyFinancialData_ErrorTrackReconciliation
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents cboEntity As DrateTix.DralaNor_LookUp
-    Friend WithEvents cboGroup As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
     Friend WithEvents lblGroup As System.Windows.Forms.Label
     Friend WithEvents lblEntity As System.Windows.Forms.Label
     Friend WithEvents lblFromPeriod As System.Windows.Forms.Label
     Friend WithEvents lblSelectPeriod As System.Windows.Forms.Label
-    Friend WithEvents cboFromPeriod As DrateTix.DralaNor_LookUp
-    Public WithEvents chkSaveUponClosing As DralaNorControl.DralaNor_CheckBoxThm
+    Friend WithEvents cboFromPeriod As DrateTix.FMerge_LookUp
+    Public WithEvents chkSaveUponClosing As DralaNorControl.FMerge_CheckBoxThm
     Friend WithEvents lblFilterOptionLine As System.Windows.Forms.Label
     Friend WithEvents chkSelectAll As System.Windows.Forms.CheckBox
-    Friend WithEvents cboKeyFinancialDataSetup As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboKeyFinancialDataSetup As DrateTix.FMerge_LookUp
     Friend WithEvents lblKeyFinancialData As System.Windows.Forms.Label
 End Class

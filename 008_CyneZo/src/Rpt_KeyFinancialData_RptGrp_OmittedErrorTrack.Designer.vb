@@ -74,7 +74,7 @@ Partial Class Rpt_KeyFinancialData_RptGrp_OmittedErrorTrack
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Number
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -83,7 +83,7 @@ Partial Class Rpt_KeyFinancialData_RptGrp_OmittedErrorTrack
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Basic
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -134,7 +134,7 @@ Partial Class Rpt_KeyFinancialData_RptGrp_OmittedErrorTrack
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Number
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -143,7 +143,7 @@ Partial Class Rpt_KeyFinancialData_RptGrp_OmittedErrorTrack
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Advance
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -185,7 +185,7 @@ Partial Class Rpt_KeyFinancialData_RptGrp_OmittedErrorTrack
         Me.cboKeyFinancialDataSetup.assemblyName = Nothing
         Me.cboKeyFinancialDataSetup.BackColor = System.Drawing.Color.Transparent
         Me.cboKeyFinancialDataSetup.ConnectionString = Nothing
-        Me.cboKeyFinancialDataSetup.DataType = DrateTix.FMerge_LookUp.intDataType.Number
+        Me.cboKeyFinancialDataSetup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboKeyFinancialDataSetup.DecimalPoint = 0
         Me.cboKeyFinancialDataSetup.IncludeField = Nothing
         Me.cboKeyFinancialDataSetup.IncludeID = False
@@ -194,7 +194,7 @@ Partial Class Rpt_KeyFinancialData_RptGrp_OmittedErrorTrack
         Me.cboKeyFinancialDataSetup.MaxLength = Nothing
         Me.cboKeyFinancialDataSetup.Name = "cboKeyFinancialDataSetup"
         Me.cboKeyFinancialDataSetup.OrderBy = Nothing
-        Me.cboKeyFinancialDataSetup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Basic
+        Me.cboKeyFinancialDataSetup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboKeyFinancialDataSetup.ReturnValue = Nothing
         Me.cboKeyFinancialDataSetup.RowsPerPage = 0
         Me.cboKeyFinancialDataSetup.SetQuerry = Nothing

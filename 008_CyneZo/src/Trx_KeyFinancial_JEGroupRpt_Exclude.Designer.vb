@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_KeyFinancial_JEGroupRpt_Exclude
-    Inherits CyneZo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -138,7 +138,7 @@ Partial Class Trx_KeyFinancial_JEGroupRpt_Exclude
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.varchar
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -147,7 +147,7 @@ Partial Class Trx_KeyFinancial_JEGroupRpt_Exclude
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Data
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -318,7 +318,7 @@ Partial Class Trx_KeyFinancial_JEGroupRpt_Exclude
         Me.cboJournalEntry.assemblyName = ""
         Me.cboJournalEntry.BackColor = System.Drawing.Color.Transparent
         Me.cboJournalEntry.ConnectionString = Nothing
-        Me.cboJournalEntry.DataType = DrateTix.FMerge_LookUp.intDataType.varchar
+        Me.cboJournalEntry.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboJournalEntry.DecimalPoint = 0
         Me.cboJournalEntry.IncludeField = Nothing
         Me.cboJournalEntry.IncludeID = False
@@ -327,7 +327,7 @@ Partial Class Trx_KeyFinancial_JEGroupRpt_Exclude
         Me.cboJournalEntry.MaxLength = Nothing
         Me.cboJournalEntry.Name = "cboJournalEntry"
         Me.cboJournalEntry.OrderBy = Nothing
-        Me.cboJournalEntry.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Data
+        Me.cboJournalEntry.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboJournalEntry.ReturnValue = Nothing
         Me.cboJournalEntry.RowsPerPage = 0
         Me.cboJournalEntry.SetQuerry = Nothing
@@ -419,7 +419,7 @@ Partial Class Trx_KeyFinancial_JEGroupRpt_Exclude
         Me.cboGroup.assemblyName = "CyneZo"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.varchar
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -428,7 +428,7 @@ Partial Class Trx_KeyFinancial_JEGroupRpt_Exclude
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Data
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -495,7 +495,7 @@ Partial Class Trx_KeyFinancial_JEGroupRpt_Exclude
         Me.cboListingJr.assemblyName = ""
         Me.cboListingJr.BackColor = System.Drawing.Color.Transparent
         Me.cboListingJr.ConnectionString = Nothing
-        Me.cboListingJr.DataType = DrateTix.FMerge_LookUp.intDataType.varchar
+        Me.cboListingJr.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboListingJr.DecimalPoint = 0
         Me.cboListingJr.IncludeField = Nothing
         Me.cboListingJr.IncludeID = False
@@ -504,7 +504,7 @@ Partial Class Trx_KeyFinancial_JEGroupRpt_Exclude
         Me.cboListingJr.MaxLength = Nothing
         Me.cboListingJr.Name = "cboListingJr"
         Me.cboListingJr.OrderBy = Nothing
-        Me.cboListingJr.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Data
+        Me.cboListingJr.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboListingJr.ReturnValue = Nothing
         Me.cboListingJr.RowsPerPage = 0
         Me.cboListingJr.SetQuerry = Nothing
@@ -545,7 +545,7 @@ Partial Class Trx_KeyFinancial_JEGroupRpt_Exclude
         Me.cboListingGrp.assemblyName = "CyneZo"
         Me.cboListingGrp.BackColor = System.Drawing.Color.Transparent
         Me.cboListingGrp.ConnectionString = Nothing
-        Me.cboListingGrp.DataType = DrateTix.FMerge_LookUp.intDataType.varchar
+        Me.cboListingGrp.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboListingGrp.DecimalPoint = 0
         Me.cboListingGrp.IncludeField = Nothing
         Me.cboListingGrp.IncludeID = False
@@ -554,7 +554,7 @@ Partial Class Trx_KeyFinancial_JEGroupRpt_Exclude
         Me.cboListingGrp.MaxLength = Nothing
         Me.cboListingGrp.Name = "cboListingGrp"
         Me.cboListingGrp.OrderBy = Nothing
-        Me.cboListingGrp.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Data
+        Me.cboListingGrp.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboListingGrp.ReturnValue = Nothing
         Me.cboListingGrp.RowsPerPage = 0
         Me.cboListingGrp.SetQuerry = Nothing

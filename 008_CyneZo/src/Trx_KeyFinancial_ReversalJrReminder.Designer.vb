@@ -142,7 +142,7 @@ Partial Class Trx_KeyFinancial_ReversalJrReminder
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.intNormal
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -151,7 +151,7 @@ Partial Class Trx_KeyFinancial_ReversalJrReminder
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intnormalType
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -192,7 +192,7 @@ Partial Class Trx_KeyFinancial_ReversalJrReminder
         Me.cboPeriod.assemblyName = Nothing
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.intNormal
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -258,7 +258,7 @@ Partial Class Trx_KeyFinancial_ReversalJrReminder
         Me.cboEntitySec.assemblyName = Nothing
         Me.cboEntitySec.BackColor = System.Drawing.Color.Transparent
         Me.cboEntitySec.ConnectionString = Nothing
-        Me.cboEntitySec.DataType = DrateTix.FMerge_LookUp.intDataType.intNormal
+        Me.cboEntitySec.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntitySec.DecimalPoint = 0
         Me.cboEntitySec.IncludeField = Nothing
         Me.cboEntitySec.IncludeID = False
@@ -267,7 +267,7 @@ Partial Class Trx_KeyFinancial_ReversalJrReminder
         Me.cboEntitySec.MaxLength = Nothing
         Me.cboEntitySec.Name = "cboEntitySec"
         Me.cboEntitySec.OrderBy = Nothing
-        Me.cboEntitySec.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intnormalType
+        Me.cboEntitySec.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntitySec.ReturnValue = Nothing
         Me.cboEntitySec.RowsPerPage = 0
         Me.cboEntitySec.SetQuerry = Nothing
@@ -280,7 +280,7 @@ Partial Class Trx_KeyFinancial_ReversalJrReminder
         '
         'txtAggregate
         '
-        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.intNormal
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate.Location = New System.Drawing.Point(741, 75)
         Me.txtAggregate.Name = "txtAggregate"
         Me.txtAggregate.Size = New System.Drawing.Size(42, 20)
@@ -309,7 +309,7 @@ Partial Class Trx_KeyFinancial_ReversalJrReminder
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.intNormal
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -318,7 +318,7 @@ Partial Class Trx_KeyFinancial_ReversalJrReminder
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intnormalType
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -337,7 +337,7 @@ Partial Class Trx_KeyFinancial_ReversalJrReminder
         Me.cboInvestCompany.assemblyName = "CyneZo"
         Me.cboInvestCompany.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestCompany.ConnectionString = Nothing
-        Me.cboInvestCompany.DataType = DrateTix.FMerge_LookUp.intDataType.intNormal
+        Me.cboInvestCompany.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestCompany.DecimalPoint = 0
         Me.cboInvestCompany.IncludeField = Nothing
         Me.cboInvestCompany.IncludeID = False
@@ -346,7 +346,7 @@ Partial Class Trx_KeyFinancial_ReversalJrReminder
         Me.cboInvestCompany.MaxLength = Nothing
         Me.cboInvestCompany.Name = "cboInvestCompany"
         Me.cboInvestCompany.OrderBy = Nothing
-        Me.cboInvestCompany.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intnormalType
+        Me.cboInvestCompany.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestCompany.ReturnValue = Nothing
         Me.cboInvestCompany.RowsPerPage = 0
         Me.cboInvestCompany.SetQuerry = Nothing
@@ -367,7 +367,7 @@ Partial Class Trx_KeyFinancial_ReversalJrReminder
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.intNormal
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemarks.Location = New System.Drawing.Point(509, 39)
         Me.txtRemarks.MaxLength = 500
@@ -400,7 +400,7 @@ Partial Class Trx_KeyFinancial_ReversalJrReminder
         '
         'txtAggregate3
         '
-        Me.txtAggregate3.DataType = DrateTix.FMerge_TextBox.intDataType.intNormal
+        Me.txtAggregate3.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate3.Location = New System.Drawing.Point(737, 103)
         Me.txtAggregate3.Name = "txtAggregate3"
         Me.txtAggregate3.Size = New System.Drawing.Size(42, 20)

@@ -156,7 +156,7 @@ Partial Class W_BatchKeyFinancialData
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.[Nothing]
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -165,7 +165,7 @@ Partial Class W_BatchKeyFinancialData
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Nothing]
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -262,7 +262,7 @@ Partial Class W_BatchKeyFinancialData
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.[Nothing]
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -271,7 +271,7 @@ Partial Class W_BatchKeyFinancialData
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Nothing]
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -309,7 +309,7 @@ Partial Class W_BatchKeyFinancialData
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.[Nothing]
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -318,7 +318,7 @@ Partial Class W_BatchKeyFinancialData
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Value
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing

@@ -28,7 +28,7 @@ Partial Class W_CopyJournalEntryData
         Me.Panel14 = New System.Windows.Forms.Panel
         Me.lblFinishText = New System.Windows.Forms.Label
         Me.lblFinishHeader = New System.Windows.Forms.Label
-        Me.dgResult = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.dgResult = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.Panel16 = New System.Windows.Forms.Panel
         Me.BlendPanel8 = New VbPowerPack.BlendPanel
         Me.Label70 = New System.Windows.Forms.Label
@@ -39,11 +39,11 @@ Partial Class W_CopyJournalEntryData
         Me.Panel4 = New System.Windows.Forms.Panel
         Me.btnWorking = New VbPowerPack.ImageButton
         Me.Label25 = New System.Windows.Forms.Label
-        Me.txtAggregateCode = New DrateTix.DralaNor_TextBox
+        Me.txtAggregateCode = New DrateTix.FMerge_TextBox
         Me.Label23 = New System.Windows.Forms.Label
         Me.Label24 = New System.Windows.Forms.Label
         Me.chkJournal = New System.Windows.Forms.CheckBox
-        Me.dgJournal = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.dgJournal = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.Label12 = New System.Windows.Forms.Label
         Me.Panel3 = New System.Windows.Forms.Panel
         Me.BlendPanel3 = New VbPowerPack.BlendPanel
@@ -56,8 +56,8 @@ Partial Class W_CopyJournalEntryData
         Me.pnlEntity = New System.Windows.Forms.Panel
         Me.chkRptGrpExclu = New System.Windows.Forms.CheckBox
         Me.lblAggregateCode3 = New System.Windows.Forms.Label
-        Me.txtAggregateCode3 = New DrateTix.DralaNor_TextBox
-        Me.txtRemarks = New DrateTix.DralaNor_TextBox
+        Me.txtAggregateCode3 = New DrateTix.FMerge_TextBox
+        Me.txtRemarks = New DrateTix.FMerge_TextBox
         Me.lblRemarks = New System.Windows.Forms.Label
         Me.chkFilterExistingData = New System.Windows.Forms.CheckBox
         Me.rbtnPreviousYear = New System.Windows.Forms.RadioButton
@@ -66,13 +66,13 @@ Partial Class W_CopyJournalEntryData
         Me.lblProcessType = New System.Windows.Forms.Label
         Me.lblProcessTypeLine = New System.Windows.Forms.Label
         Me.lblAggregateCode2 = New System.Windows.Forms.Label
-        Me.txtAggregateCode2 = New DrateTix.DralaNor_TextBox
+        Me.txtAggregateCode2 = New DrateTix.FMerge_TextBox
         Me.lblReportingGroup = New System.Windows.Forms.Label
-        Me.cboGroup = New DrateTix.DralaNor_LookUp
+        Me.cboGroup = New DrateTix.FMerge_LookUp
         Me.lblPeriod = New System.Windows.Forms.Label
-        Me.dtpDate = New DralaNorControl.DralaNor_DatePicker
+        Me.dtpDate = New DralaNorControl.FMerge_DatePicker
         Me.lbldate = New System.Windows.Forms.Label
-        Me.cboPeriod = New DrateTix.DralaNor_LookUp
+        Me.cboPeriod = New DrateTix.FMerge_LookUp
         Me.lblGroupEntity = New System.Windows.Forms.Label
         Me.lblGroupEntityLine = New System.Windows.Forms.Label
         Me.lblSubsiText = New System.Windows.Forms.Label
@@ -326,7 +326,7 @@ Partial Class W_CopyJournalEntryData
         '
         'txtAggregateCode
         '
-        Me.txtAggregateCode.DataType = DrateTix.DralaNor_TextBox.intDataType.StringData
+        Me.txtAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode.Location = New System.Drawing.Point(110, 58)
         Me.txtAggregateCode.Name = "txtAggregateCode"
         Me.txtAggregateCode.Size = New System.Drawing.Size(195, 21)
@@ -531,7 +531,7 @@ Partial Class W_CopyJournalEntryData
         '
         'txtAggregateCode3
         '
-        Me.txtAggregateCode3.DataType = DrateTix.DralaNor_TextBox.intDataType.StringData
+        Me.txtAggregateCode3.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode3.Location = New System.Drawing.Point(179, 225)
         Me.txtAggregateCode3.MaxLength = 20
         Me.txtAggregateCode3.Name = "txtAggregateCode3"
@@ -541,7 +541,7 @@ Partial Class W_CopyJournalEntryData
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.DralaNor_TextBox.intDataType.StringData
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemarks.Location = New System.Drawing.Point(179, 252)
         Me.txtRemarks.MaxLength = 500
@@ -647,7 +647,7 @@ Partial Class W_CopyJournalEntryData
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.DralaNor_TextBox.intDataType.StringData
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(179, 198)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -673,7 +673,7 @@ Partial Class W_CopyJournalEntryData
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.DralaNor_LookUp.intDataType.StringData
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -682,7 +682,7 @@ Partial Class W_CopyJournalEntryData
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.StringQuerry
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -729,7 +729,7 @@ Partial Class W_CopyJournalEntryData
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.StringData
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -738,7 +738,7 @@ Partial Class W_CopyJournalEntryData
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.SubstringQuerry
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -1037,9 +1037,9 @@ Partial Class W_CopyJournalEntryData
     Friend WithEvents Label17 As System.Windows.Forms.Label
     Friend WithEvents Label18 As System.Windows.Forms.Label
     Friend WithEvents pnlEntity As System.Windows.Forms.Panel
-    Friend WithEvents dtpDate As DralaNorControl.DralaNor_DatePicker
+    Friend WithEvents dtpDate As DralaNorControl.FMerge_DatePicker
     Friend WithEvents lbldate As System.Windows.Forms.Label
-    Friend WithEvents cboPeriod As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
     Friend WithEvents lblGroupEntity As System.Windows.Forms.Label
     Friend WithEvents lblGroupEntityLine As System.Windows.Forms.Label
     Friend WithEvents WizardProgress As DrateTix.UI.Wizard.WizardPage
@@ -1058,18 +1058,18 @@ Partial Class W_CopyJournalEntryData
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents Label11 As System.Windows.Forms.Label
     Friend WithEvents Panel4 As System.Windows.Forms.Panel
-    Friend WithEvents dgJournal As DrateTix.DralaNor_DataGridViewEntry
+    Friend WithEvents dgJournal As DrateTix.FMerge_DataGridViewEntry
     Friend WithEvents Label12 As System.Windows.Forms.Label
     Friend WithEvents lblPeriod As System.Windows.Forms.Label
     Friend WithEvents lblReportingGroup As System.Windows.Forms.Label
-    Friend WithEvents cboGroup As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
     Friend WithEvents chkJournal As System.Windows.Forms.CheckBox
     Friend WithEvents Label25 As System.Windows.Forms.Label
-    Friend WithEvents txtAggregateCode As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtAggregateCode As DrateTix.FMerge_TextBox
     Friend WithEvents Label23 As System.Windows.Forms.Label
     Friend WithEvents Label24 As System.Windows.Forms.Label
     Friend WithEvents lblAggregateCode2 As System.Windows.Forms.Label
-    Friend WithEvents txtAggregateCode2 As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtAggregateCode2 As DrateTix.FMerge_TextBox
     Friend WithEvents btnWorking As VbPowerPack.ImageButton
     Friend WithEvents rbtnPreviousYear As System.Windows.Forms.RadioButton
     Friend WithEvents rbtnCYTD As System.Windows.Forms.RadioButton
@@ -1077,11 +1077,11 @@ Partial Class W_CopyJournalEntryData
     Friend WithEvents lblProcessType As System.Windows.Forms.Label
     Friend WithEvents lblProcessTypeLine As System.Windows.Forms.Label
     Friend WithEvents chkFilterExistingData As System.Windows.Forms.CheckBox
-    Friend WithEvents dgResult As DrateTix.DralaNor_DataGridViewEntry
-    Public WithEvents txtRemarks As DrateTix.DralaNor_TextBox
+    Friend WithEvents dgResult As DrateTix.FMerge_DataGridViewEntry
+    Public WithEvents txtRemarks As DrateTix.FMerge_TextBox
     Friend WithEvents lblRemarks As System.Windows.Forms.Label
     Friend WithEvents lblAggregateCode3 As System.Windows.Forms.Label
-    Friend WithEvents txtAggregateCode3 As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtAggregateCode3 As DrateTix.FMerge_TextBox
     Friend WithEvents lblFinishHeader As System.Windows.Forms.Label
     Friend WithEvents lblFinishText As System.Windows.Forms.Label
     Friend WithEvents chkRptGrpExclu As System.Windows.Forms.CheckBox

@@ -137,7 +137,7 @@ Public Class clsRptKeyFinancialData
             End If
 
             With objPeriod
-                .QuerryType = FMerge_LookUp.intQuerryType.UsingWordMatch
+                .QuerryType = FMerge_LookUp.intQuerryType.Normal
                 ' The CTE gives each fiscal year its highest period code. The group filter
                 ' sits on the joined period table, so years with no period rows for the group
                 ' drop out of the list.
@@ -322,7 +322,7 @@ Public Class clsRptKeyFinancialData
                 Dim strYearCode As String
                 strYearCode = cboYearLookUp.Text("Fin_Year_Code")
                 With cboPeriodLookUp
-                    .QuerryType = FMerge_LookUp.intQuerryType.UsingWordMatch
+                    .QuerryType = FMerge_LookUp.intQuerryType.Normal
                     .ConnectionString = clsConnection.strConnection
                     .SetQuerry = "SELECT Fin_Period_Code, FiscalPeriod FROM M_Period A WITH (NOLOCK) " & _
                                  "INNER JOIN M_Year B WITH (NOLOCK) ON B.Fin_Year_Code = A.Fin_Year_Code "

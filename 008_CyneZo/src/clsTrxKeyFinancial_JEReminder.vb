@@ -173,8 +173,8 @@ Public Class clsTrxKeyFinancial_JEReminder
                             "     LEFT JOIN M_BI_ReportingGroup_Main F WITH (NOLOCK) ON ISNULL(A.Fin_BI_ReportingCode,0) = F.Fin_BI_ReportingCode " & _
                             "     LEFT JOIN M_Entity_Main G WITH (NOLOCK) ON ISNULL(A.EntityCode,0) = G.Fin_Entity_Main_Code " & _
                             "WHERE A.GroupCode='" & FMergeBusiness.clsData.GroupId & "' AND FiscalYear = '" & FMergeBusiness.clsData.CurrentYear & "' AND JournalType='J' AND " & _
-                            "      ISNULL(A.Fin_BI_ReportingCode,0) = ISNULL('" & lf_QuoteText(cboInvestingCo.Get_Text("Fin_BI_ReportingCode")) & "',0) AND " & _
-                            "      ISNULL(A.EntityCode,0) = ISNULL('" & lf_QuoteText(cboEntity.Get_Text("Fin_Entity_Main_Code")) & "',0) ORDER BY JournalNo, FiscalPeriod"
+                            "      ISNULL(A.Fin_BI_ReportingCode,0) = ISNULL('" & lf_QuoteText(cboInvestingCo.Text("Fin_BI_ReportingCode")) & "',0) AND " & _
+                            "      ISNULL(A.EntityCode,0) = ISNULL('" & lf_QuoteText(cboEntity.Text("Fin_Entity_Main_Code")) & "',0) ORDER BY JournalNo, FiscalPeriod"
 
             End If
 
@@ -283,7 +283,7 @@ Public Class clsTrxKeyFinancial_JEReminder
             lopm_Group_Code.Value = FMergeBusiness.clsData.GroupId
             ' The period code comes from the lookup's Fin_Period_Code column, not from its
             ' displayed text.
-            lopm_FinPeriod_Code.Value = cboPeriod.Get_Text("Fin_Period_Code")
+            lopm_FinPeriod_Code.Value = cboPeriod.Text("Fin_Period_Code")
             lopm_Fin_KeyFin_Code.Value = sFinCode
             lopm_iType.Value = iReclassType
 

@@ -564,8 +564,8 @@ Public Class clsTrxKeyFinancial_JEntryTemplate
             spar_JournalTemplateCode.Value = txtCode.Text
             spar_GroupCode.Value = clsData.GroupId
 
-            spar_InvestingCoCode.Value = cboInvestingCo.get_Text("Fin_BI_ReportingCode")
-            spar_EntityCode.Value = cboEntity.get_Text("Fin_Entity_Main_Code")
+            spar_InvestingCoCode.Value = cboInvestingCo.Text("Fin_BI_ReportingCode")
+            spar_EntityCode.Value = cboEntity.Text("Fin_Entity_Main_Code")
 
             spar_Description.Value = txtDescription.Text
             spar_TemplateType.Value = "J"

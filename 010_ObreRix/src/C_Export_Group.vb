@@ -15,7 +15,7 @@ Imports System.Drawing.Drawing2D
 Imports System.Drawing
 Imports System.ComponentModel
 Public Class C_Export_Group
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
 #Region "Declaration"
     ''' <summary>

@@ -102,7 +102,7 @@ Partial Class C_Export_Journal
         'txtConfirmPassword
         '
         Me.txtConfirmPassword.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtConfirmPassword.DataType = DrateTix.FMerge_TextBox.intDataType.AllCharacter
+        Me.txtConfirmPassword.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtConfirmPassword.Enabled = False
         Me.txtConfirmPassword.Location = New System.Drawing.Point(181, 128)
         Me.txtConfirmPassword.MaxLength = 23
@@ -125,7 +125,7 @@ Partial Class C_Export_Journal
         'txtPassword
         '
         Me.txtPassword.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtPassword.DataType = DrateTix.FMerge_TextBox.intDataType.AllCharacter
+        Me.txtPassword.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPassword.Enabled = False
         Me.txtPassword.Location = New System.Drawing.Point(181, 102)
         Me.txtPassword.MaxLength = 23
@@ -170,7 +170,7 @@ Partial Class C_Export_Journal
         'txtExportLocation
         '
         Me.txtExportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.AllCharacter
+        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExportLocation.Enabled = False
         Me.txtExportLocation.Location = New System.Drawing.Point(181, 76)
         Me.txtExportLocation.Name = "txtExportLocation"

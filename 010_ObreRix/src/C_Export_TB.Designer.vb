@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class C_Export_TB
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -102,7 +102,7 @@ Partial Class C_Export_TB
         'txtConfirmPassword
         '
         Me.txtConfirmPassword.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtConfirmPassword.DataType = DrateTix.FMerge_TextBox.intDataType.AllCharacters
+        Me.txtConfirmPassword.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtConfirmPassword.Enabled = False
         Me.txtConfirmPassword.Location = New System.Drawing.Point(177, 131)
         Me.txtConfirmPassword.MaxLength = 23
@@ -125,7 +125,7 @@ Partial Class C_Export_TB
         'txtPassword
         '
         Me.txtPassword.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtPassword.DataType = DrateTix.FMerge_TextBox.intDataType.AllCharacters
+        Me.txtPassword.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPassword.Enabled = False
         Me.txtPassword.Location = New System.Drawing.Point(177, 105)
         Me.txtPassword.MaxLength = 23
@@ -169,7 +169,7 @@ Partial Class C_Export_TB
         'txtExportLocation
         '
         Me.txtExportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.AllCharacters
+        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExportLocation.Enabled = False
         Me.txtExportLocation.Location = New System.Drawing.Point(177, 79)
         Me.txtExportLocation.Name = "txtExportLocation"

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class C_Import_Group
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -153,7 +153,7 @@ Partial Class C_Import_Group
         'txtImportPassword
         '
         Me.txtImportPassword.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportPassword.DataType = DrateTix.FMerge_TextBox.intDataType.Char
+        Me.txtImportPassword.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportPassword.Enabled = False
         Me.txtImportPassword.Location = New System.Drawing.Point(139, 217)
         Me.txtImportPassword.MaxLength = 23
@@ -198,7 +198,7 @@ Partial Class C_Import_Group
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.Char
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Enabled = False
         Me.txtImportLocation.Location = New System.Drawing.Point(139, 191)
         Me.txtImportLocation.Name = "txtImportLocation"
@@ -247,7 +247,7 @@ Partial Class C_Import_Group
         Me.cboGroup.assemblyName = "ObreRix"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.[Char]
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -255,7 +255,7 @@ Partial Class C_Import_Group
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -325,7 +325,7 @@ Partial Class C_Import_Group
         Me.cboPeriod.assemblyName = ""
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.[Char]
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -333,7 +333,7 @@ Partial Class C_Import_Group
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard_without_where
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -355,7 +355,7 @@ Partial Class C_Import_Group
         '
         'txtCurDesc
         '
-        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Char
+        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurDesc.Enabled = False
         Me.txtCurDesc.Location = New System.Drawing.Point(216, 277)
         Me.txtCurDesc.Name = "txtCurDesc"
@@ -364,7 +364,7 @@ Partial Class C_Import_Group
         '
         'txtCurCode
         '
-        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.Char
+        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurCode.Enabled = False
         Me.txtCurCode.Location = New System.Drawing.Point(149, 277)
         Me.txtCurCode.Name = "txtCurCode"
@@ -406,7 +406,7 @@ Partial Class C_Import_Group
         '
         'txtCurRate
         '
-        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeValue
+        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCurRate.DecimalPoint = 7
         Me.txtCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -419,7 +419,7 @@ Partial Class C_Import_Group
         '
         'txtPLCurRate
         '
-        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeValue
+        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPLCurRate.DecimalPoint = 7
         Me.txtPLCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -432,7 +432,7 @@ Partial Class C_Import_Group
         '
         'txtPLCurDesc
         '
-        Me.txtPLCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Char
+        Me.txtPLCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPLCurDesc.Enabled = False
         Me.txtPLCurDesc.Location = New System.Drawing.Point(216, 307)
         Me.txtPLCurDesc.Name = "txtPLCurDesc"
@@ -441,7 +441,7 @@ Partial Class C_Import_Group
         '
         'txtPLCurCode
         '
-        Me.txtPLCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.Char
+        Me.txtPLCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPLCurCode.Enabled = False
         Me.txtPLCurCode.Location = New System.Drawing.Point(149, 307)
         Me.txtPLCurCode.Name = "txtPLCurCode"

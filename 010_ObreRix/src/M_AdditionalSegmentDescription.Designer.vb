@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_AdditionalSegmentDescription
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -118,7 +118,7 @@ Partial Class M_AdditionalSegmentDescription
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.StringData
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(185, 129)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -197,7 +197,7 @@ Partial Class M_AdditionalSegmentDescription
         Me.cboHeader.assemblyName = "ObreRix"
         Me.cboHeader.BackColor = System.Drawing.Color.Transparent
         Me.cboHeader.ConnectionString = Nothing
-        Me.cboHeader.DataType = DrateTix.FMerge_LookUp.intDataType.StringData
+        Me.cboHeader.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboHeader.DecimalPoint = 0
         Me.cboHeader.IncludeField = Nothing
         Me.cboHeader.IncludeID = False
@@ -206,7 +206,7 @@ Partial Class M_AdditionalSegmentDescription
         Me.cboHeader.MaxLength = Nothing
         Me.cboHeader.Name = "cboHeader"
         Me.cboHeader.OrderBy = Nothing
-        Me.cboHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL
+        Me.cboHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboHeader.ReturnValue = Nothing
         Me.cboHeader.RowsPerPage = 0
         Me.cboHeader.SetQuerry = Nothing
@@ -219,7 +219,7 @@ Partial Class M_AdditionalSegmentDescription
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.StringData
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCode.Location = New System.Drawing.Point(185, 93)
         Me.txtCode.MaxLength = 6
@@ -236,7 +236,7 @@ Partial Class M_AdditionalSegmentDescription
         Me.cboTypeOfAccount.assemblyName = Nothing
         Me.cboTypeOfAccount.BackColor = System.Drawing.Color.Transparent
         Me.cboTypeOfAccount.ConnectionString = Nothing
-        Me.cboTypeOfAccount.DataType = DrateTix.FMerge_LookUp.intDataType.StringData
+        Me.cboTypeOfAccount.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTypeOfAccount.DecimalPoint = 0
         Me.cboTypeOfAccount.IncludeField = Nothing
         Me.cboTypeOfAccount.IncludeID = False
@@ -245,7 +245,7 @@ Partial Class M_AdditionalSegmentDescription
         Me.cboTypeOfAccount.MaxLength = Nothing
         Me.cboTypeOfAccount.Name = "cboTypeOfAccount"
         Me.cboTypeOfAccount.OrderBy = Nothing
-        Me.cboTypeOfAccount.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL
+        Me.cboTypeOfAccount.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTypeOfAccount.ReturnValue = Nothing
         Me.cboTypeOfAccount.RowsPerPage = 0
         Me.cboTypeOfAccount.SetQuerry = Nothing

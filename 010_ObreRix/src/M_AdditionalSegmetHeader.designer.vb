@@ -81,7 +81,7 @@ Partial Class M_AdditionalSegmetHeader
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.CharacterDataType
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtCode.Location = New System.Drawing.Point(168, 75)
         Me.txtCode.MaxLength = 20
@@ -135,7 +135,7 @@ Partial Class M_AdditionalSegmetHeader
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.CharacterDataType
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(168, 111)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

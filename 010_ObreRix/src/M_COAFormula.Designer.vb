@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_COAFormula
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -256,7 +256,7 @@ Partial Class M_COAFormula
         Me.cboCOALevelOne.assemblyName = Nothing
         Me.cboCOALevelOne.BackColor = System.Drawing.Color.Transparent
         Me.cboCOALevelOne.ConnectionString = Nothing
-        Me.cboCOALevelOne.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboCOALevelOne.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCOALevelOne.DecimalPoint = 0
         Me.cboCOALevelOne.IncludeField = Nothing
         Me.cboCOALevelOne.IncludeID = False
@@ -264,7 +264,7 @@ Partial Class M_COAFormula
         Me.cboCOALevelOne.MaxLength = Nothing
         Me.cboCOALevelOne.Name = "cboCOALevelOne"
         Me.cboCOALevelOne.OrderBy = Nothing
-        Me.cboCOALevelOne.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextType
+        Me.cboCOALevelOne.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCOALevelOne.ReturnValue = Nothing
         Me.cboCOALevelOne.RowsPerPage = 0
         Me.cboCOALevelOne.SetQuerry = Nothing
@@ -282,7 +282,7 @@ Partial Class M_COAFormula
         Me.cboFromAccCode.assemblyName = Nothing
         Me.cboFromAccCode.BackColor = System.Drawing.Color.Transparent
         Me.cboFromAccCode.ConnectionString = Nothing
-        Me.cboFromAccCode.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboFromAccCode.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromAccCode.DecimalPoint = 0
         Me.cboFromAccCode.IncludeField = Nothing
         Me.cboFromAccCode.IncludeID = False
@@ -290,7 +290,7 @@ Partial Class M_COAFormula
         Me.cboFromAccCode.MaxLength = Nothing
         Me.cboFromAccCode.Name = "cboFromAccCode"
         Me.cboFromAccCode.OrderBy = Nothing
-        Me.cboFromAccCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextType
+        Me.cboFromAccCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromAccCode.ReturnValue = Nothing
         Me.cboFromAccCode.RowsPerPage = 0
         Me.cboFromAccCode.SetQuerry = Nothing
@@ -308,7 +308,7 @@ Partial Class M_COAFormula
         Me.cboToAccCode.assemblyName = Nothing
         Me.cboToAccCode.BackColor = System.Drawing.Color.Transparent
         Me.cboToAccCode.ConnectionString = Nothing
-        Me.cboToAccCode.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboToAccCode.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToAccCode.DecimalPoint = 0
         Me.cboToAccCode.IncludeField = Nothing
         Me.cboToAccCode.IncludeID = False
@@ -316,7 +316,7 @@ Partial Class M_COAFormula
         Me.cboToAccCode.MaxLength = Nothing
         Me.cboToAccCode.Name = "cboToAccCode"
         Me.cboToAccCode.OrderBy = Nothing
-        Me.cboToAccCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextType
+        Me.cboToAccCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToAccCode.ReturnValue = Nothing
         Me.cboToAccCode.RowsPerPage = 0
         Me.cboToAccCode.SetQuerry = Nothing
@@ -357,7 +357,7 @@ Partial Class M_COAFormula
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -365,7 +365,7 @@ Partial Class M_COAFormula
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextType
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -383,7 +383,7 @@ Partial Class M_COAFormula
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -391,7 +391,7 @@ Partial Class M_COAFormula
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextType
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing

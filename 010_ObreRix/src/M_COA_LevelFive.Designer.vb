@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_COA_LevelFive
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -277,7 +277,7 @@ Partial Class M_COA_LevelFive
         Me.cboFilterEntity.assemblyName = Nothing
         Me.cboFilterEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboFilterEntity.ConnectionString = Nothing
-        Me.cboFilterEntity.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboFilterEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFilterEntity.DecimalPoint = 0
         Me.cboFilterEntity.IncludeField = Nothing
         Me.cboFilterEntity.IncludeID = False
@@ -286,7 +286,7 @@ Partial Class M_COA_LevelFive
         Me.cboFilterEntity.MaxLength = Nothing
         Me.cboFilterEntity.Name = "cboFilterEntity"
         Me.cboFilterEntity.OrderBy = Nothing
-        Me.cboFilterEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SingleTable_SingleBusiness
+        Me.cboFilterEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFilterEntity.ReturnValue = Nothing
         Me.cboFilterEntity.RowsPerPage = 0
         Me.cboFilterEntity.SetQuerry = Nothing

@@ -1,7 +1,7 @@
 Imports FMergeBusiness
 
 Public Class M_COA_LevelFive
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Local declaration
     Dim iCurRow As Integer

@@ -335,7 +335,7 @@ Partial Class M_COA_LevelFour
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemarks.Location = New System.Drawing.Point(229, 417)
         Me.txtRemarks.MaxLength = 100
@@ -368,7 +368,7 @@ Partial Class M_COA_LevelFour
         '
         'txtHierarchy
         '
-        Me.txtHierarchy.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtHierarchy.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtHierarchy.Enabled = False
         Me.txtHierarchy.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtHierarchy.Location = New System.Drawing.Point(229, 504)
@@ -382,7 +382,7 @@ Partial Class M_COA_LevelFour
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDescription.Location = New System.Drawing.Point(229, 155)
         Me.txtDescription.MaxLength = 100
@@ -394,7 +394,7 @@ Partial Class M_COA_LevelFour
         'txtAccountCode
         '
         Me.txtAccountCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAccountCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAccountCode.Location = New System.Drawing.Point(334, 126)
         Me.txtAccountCode.MaxLength = 6
@@ -411,7 +411,7 @@ Partial Class M_COA_LevelFour
         Me.cboLevel3AccountCode.assemblyName = "ObreRix"
         Me.cboLevel3AccountCode.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel3AccountCode.ConnectionString = Nothing
-        Me.cboLevel3AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.stringType
+        Me.cboLevel3AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel3AccountCode.DecimalPoint = 0
         Me.cboLevel3AccountCode.IncludeField = Nothing
         Me.cboLevel3AccountCode.IncludeID = False
@@ -438,7 +438,7 @@ Partial Class M_COA_LevelFour
         Me.cboTypeOfAccount.assemblyName = Nothing
         Me.cboTypeOfAccount.BackColor = System.Drawing.Color.Transparent
         Me.cboTypeOfAccount.ConnectionString = Nothing
-        Me.cboTypeOfAccount.DataType = DrateTix.FMerge_LookUp.intDataType.stringType
+        Me.cboTypeOfAccount.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTypeOfAccount.DecimalPoint = 0
         Me.cboTypeOfAccount.IncludeField = Nothing
         Me.cboTypeOfAccount.IncludeID = False
@@ -465,7 +465,7 @@ Partial Class M_COA_LevelFour
         Me.cboMainCategory.assemblyName = "ObreRix"
         Me.cboMainCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboMainCategory.ConnectionString = Nothing
-        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.stringType
+        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMainCategory.DecimalPoint = 0
         Me.cboMainCategory.IncludeField = Nothing
         Me.cboMainCategory.IncludeID = False
@@ -491,7 +491,7 @@ Partial Class M_COA_LevelFour
         Me.cboSubCategory.assemblyName = "ObreRix"
         Me.cboSubCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboSubCategory.ConnectionString = Nothing
-        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.stringType
+        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSubCategory.DecimalPoint = 0
         Me.cboSubCategory.IncludeField = Nothing
         Me.cboSubCategory.IncludeID = False
@@ -513,7 +513,7 @@ Partial Class M_COA_LevelFour
         'txtDisableAccountCode
         '
         Me.txtDisableAccountCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDisableAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtDisableAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisableAccountCode.Enabled = False
         Me.txtDisableAccountCode.Location = New System.Drawing.Point(229, 126)
         Me.txtDisableAccountCode.Name = "txtDisableAccountCode"
@@ -530,7 +530,7 @@ Partial Class M_COA_LevelFour
         Me.cboLevelOne.assemblyName = Nothing
         Me.cboLevelOne.BackColor = System.Drawing.Color.Transparent
         Me.cboLevelOne.ConnectionString = Nothing
-        Me.cboLevelOne.DataType = DrateTix.FMerge_LookUp.intDataType.stringType
+        Me.cboLevelOne.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevelOne.DecimalPoint = 0
         Me.cboLevelOne.IncludeField = Nothing
         Me.cboLevelOne.IncludeID = False

@@ -100,7 +100,7 @@ Partial Class M_COA_LevelThree
         'txtAccountCode
         '
         Me.txtAccountCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.Integer
+        Me.txtAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAccountCode.Location = New System.Drawing.Point(276, 115)
         Me.txtAccountCode.MaxLength = 5
         Me.txtAccountCode.Name = "txtAccountCode"
@@ -111,7 +111,7 @@ Partial Class M_COA_LevelThree
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.Integer
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(223, 150)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -200,7 +200,7 @@ Partial Class M_COA_LevelThree
         Me.cboLevel2AccountCode.assemblyName = Nothing
         Me.cboLevel2AccountCode.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel2AccountCode.ConnectionString = Nothing
-        Me.cboLevel2AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.integerId
+        Me.cboLevel2AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel2AccountCode.DecimalPoint = 0
         Me.cboLevel2AccountCode.IncludeField = Nothing
         Me.cboLevel2AccountCode.IncludeID = False
@@ -209,7 +209,7 @@ Partial Class M_COA_LevelThree
         Me.cboLevel2AccountCode.MaxLength = Nothing
         Me.cboLevel2AccountCode.Name = "cboLevel2AccountCode"
         Me.cboLevel2AccountCode.OrderBy = Nothing
-        Me.cboLevel2AccountCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.longQuerry
+        Me.cboLevel2AccountCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel2AccountCode.ReturnValue = Nothing
         Me.cboLevel2AccountCode.RowsPerPage = 0
         Me.cboLevel2AccountCode.SetQuerry = Nothing
@@ -221,7 +221,7 @@ Partial Class M_COA_LevelThree
         'txtDisableAccountCode
         '
         Me.txtDisableAccountCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDisableAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.Integer
+        Me.txtDisableAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisableAccountCode.Location = New System.Drawing.Point(223, 115)
         Me.txtDisableAccountCode.Name = "txtDisableAccountCode"
         Me.txtDisableAccountCode.ReadOnly = True

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_COA_LevelTwo
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -99,7 +99,7 @@ Partial Class M_COA_LevelTwo
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.dtString
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(219, 165)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -110,7 +110,7 @@ Partial Class M_COA_LevelTwo
         'txtAccountCode
         '
         Me.txtAccountCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.dtString
+        Me.txtAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAccountCode.Location = New System.Drawing.Point(269, 132)
         Me.txtAccountCode.MaxLength = 4
         Me.txtAccountCode.Name = "txtAccountCode"
@@ -201,7 +201,7 @@ Partial Class M_COA_LevelTwo
         Me.cboLevel1AccountCode.assemblyName = Nothing
         Me.cboLevel1AccountCode.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel1AccountCode.ConnectionString = Nothing
-        Me.cboLevel1AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.dtString
+        Me.cboLevel1AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel1AccountCode.DecimalPoint = 0
         Me.cboLevel1AccountCode.IncludeField = Nothing
         Me.cboLevel1AccountCode.IncludeID = False
@@ -210,7 +210,7 @@ Partial Class M_COA_LevelTwo
         Me.cboLevel1AccountCode.MaxLength = Nothing
         Me.cboLevel1AccountCode.Name = "cboLevel1AccountCode"
         Me.cboLevel1AccountCode.OrderBy = Nothing
-        Me.cboLevel1AccountCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.qyNONE
+        Me.cboLevel1AccountCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel1AccountCode.ReturnValue = Nothing
         Me.cboLevel1AccountCode.RowsPerPage = 0
         Me.cboLevel1AccountCode.SetQuerry = Nothing
@@ -223,7 +223,7 @@ Partial Class M_COA_LevelTwo
         'txtDisableAccountCode
         '
         Me.txtDisableAccountCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDisableAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.dtString
+        Me.txtDisableAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisableAccountCode.Location = New System.Drawing.Point(219, 132)
         Me.txtDisableAccountCode.Name = "txtDisableAccountCode"
         Me.txtDisableAccountCode.ReadOnly = True

@@ -87,7 +87,7 @@ Partial Class M_DCF_TranxDesc
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtCode.Location = New System.Drawing.Point(168, 75)
         Me.txtCode.MaxLength = 8
@@ -141,7 +141,7 @@ Partial Class M_DCF_TranxDesc
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(168, 111)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

@@ -3,7 +3,7 @@ Imports FMergeSecurity.clsSecurity
 Imports FmergeWizard.clsWizard
 
 Partial Public Class M_Entity
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
 #Region " Variables "
 

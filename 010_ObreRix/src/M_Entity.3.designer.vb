@@ -1,5 +1,5 @@
 Partial Class M_Entity
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents Label5 As System.Windows.Forms.Label

@@ -7,7 +7,7 @@ Imports System.Drawing.Printing
 #End Region
 
 Partial Public Class M_Entity
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
 #Region " Declaration "
 

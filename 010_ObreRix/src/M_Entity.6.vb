@@ -1,7 +1,7 @@
 Imports FMergeBusiness
 
 Partial Public Class M_Entity
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
 
     Private Sub tabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.SelectedIndexChanged

@@ -1,5 +1,5 @@
 Partial Class M_Entity
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -320,7 +320,7 @@ Partial Class M_Entity
         '
         'txtCompRegNo
         '
-        Me.txtCompRegNo.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtCompRegNo.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCompRegNo.Location = New System.Drawing.Point(189, 50)
         Me.txtCompRegNo.MaxLength = 50
         Me.txtCompRegNo.Name = "txtCompRegNo"
@@ -386,7 +386,7 @@ Partial Class M_Entity
         'txtEntityID
         '
         Me.txtEntityID.BackColor = System.Drawing.Color.LightYellow
-        Me.txtEntityID.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtEntityID.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEntityID.Location = New System.Drawing.Point(189, 26)
         Me.txtEntityID.MaxLength = 8
         Me.txtEntityID.Name = "txtEntityID"
@@ -476,7 +476,7 @@ Partial Class M_Entity
         'txtTotalInvestmentCost
         '
         Me.txtTotalInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtTotalInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Long
+        Me.txtTotalInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtTotalInvestmentCost.DecimalPoint = 0
         Me.txtTotalInvestmentCost.Enabled = False
         Me.txtTotalInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -491,7 +491,7 @@ Partial Class M_Entity
         'txtExchangeRate
         '
         Me.txtExchangeRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtExchangeRate.DataType = DrateTix.FMerge_NumberBox.intDataType.[Double]
+        Me.txtExchangeRate.DataType = DrateTix.FMerge_NumberBox.intDataType.[Decimal]
         Me.txtExchangeRate.DecimalPoint = 13
         Me.txtExchangeRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtExchangeRate.Location = New System.Drawing.Point(599, 244)
@@ -538,7 +538,7 @@ Partial Class M_Entity
         'txtUltimateHolding
         '
         Me.txtUltimateHolding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtUltimateHolding.DataType = DrateTix.FMerge_NumberBox.intDataType.[Double]
+        Me.txtUltimateHolding.DataType = DrateTix.FMerge_NumberBox.intDataType.[Decimal]
         Me.txtUltimateHolding.DecimalPoint = 12
         Me.txtUltimateHolding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtUltimateHolding.Location = New System.Drawing.Point(599, 390)
@@ -552,7 +552,7 @@ Partial Class M_Entity
         'txtIntermediateHolding
         '
         Me.txtIntermediateHolding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtIntermediateHolding.DataType = DrateTix.FMerge_NumberBox.intDataType.[Double]
+        Me.txtIntermediateHolding.DataType = DrateTix.FMerge_NumberBox.intDataType.[Decimal]
         Me.txtIntermediateHolding.DecimalPoint = 12
         Me.txtIntermediateHolding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtIntermediateHolding.Location = New System.Drawing.Point(599, 360)
@@ -566,7 +566,7 @@ Partial Class M_Entity
         'txtImmediateHolding
         '
         Me.txtImmediateHolding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.txtImmediateHolding.DataType = DrateTix.FMerge_NumberBox.intDataType.[Double]
+        Me.txtImmediateHolding.DataType = DrateTix.FMerge_NumberBox.intDataType.[Decimal]
         Me.txtImmediateHolding.DecimalPoint = 12
         Me.txtImmediateHolding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtImmediateHolding.Location = New System.Drawing.Point(599, 330)
@@ -636,7 +636,7 @@ Partial Class M_Entity
         'txtAssociateCost
         '
         Me.txtAssociateCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtAssociateCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Long
+        Me.txtAssociateCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtAssociateCost.DecimalPoint = 0
         Me.txtAssociateCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAssociateCost.Location = New System.Drawing.Point(599, 219)
@@ -684,7 +684,7 @@ Partial Class M_Entity
         'txtParvalue
         '
         Me.txtParvalue.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtParvalue.DataType = DrateTix.FMerge_NumberBox.intDataType.[Double]
+        Me.txtParvalue.DataType = DrateTix.FMerge_NumberBox.intDataType.[Decimal]
         Me.txtParvalue.DecimalPoint = 6
         Me.txtParvalue.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtParvalue.Location = New System.Drawing.Point(599, 161)
@@ -713,7 +713,7 @@ Partial Class M_Entity
         Me.cboCurrency.assemblyName = Nothing
         Me.cboCurrency.BackColor = System.Drawing.Color.Transparent
         Me.cboCurrency.ConnectionString = Nothing
-        Me.cboCurrency.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboCurrency.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCurrency.DecimalPoint = 0
         Me.cboCurrency.IncludeField = Nothing
         Me.cboCurrency.IncludeID = False
@@ -766,7 +766,7 @@ Partial Class M_Entity
         '
         'txtGroupName
         '
-        Me.txtGroupName.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtGroupName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtGroupName.Location = New System.Drawing.Point(189, 173)
         Me.txtGroupName.MaxLength = 100
         Me.txtGroupName.Name = "txtGroupName"
@@ -782,7 +782,7 @@ Partial Class M_Entity
         Me.cboInvestingCompanyName.assemblyName = Nothing
         Me.cboInvestingCompanyName.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestingCompanyName.ConnectionString = Nothing
-        Me.cboInvestingCompanyName.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboInvestingCompanyName.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestingCompanyName.DecimalPoint = 0
         Me.cboInvestingCompanyName.Enabled = False
         Me.cboInvestingCompanyName.IncludeField = Nothing
@@ -842,7 +842,7 @@ Partial Class M_Entity
         '
         'txtGroupShortName
         '
-        Me.txtGroupShortName.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtGroupShortName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtGroupShortName.Location = New System.Drawing.Point(189, 199)
         Me.txtGroupShortName.Name = "txtGroupShortName"
         Me.txtGroupShortName.Size = New System.Drawing.Size(214, 20)
@@ -862,7 +862,7 @@ Partial Class M_Entity
         '
         'txtShortName
         '
-        Me.txtShortName.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtShortName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtShortName.Location = New System.Drawing.Point(189, 98)
         Me.txtShortName.Name = "txtShortName"
         Me.txtShortName.Size = New System.Drawing.Size(214, 20)
@@ -883,7 +883,7 @@ Partial Class M_Entity
         'txtNoofShare
         '
         Me.txtNoofShare.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtNoofShare.DataType = DrateTix.FMerge_NumberBox.intDataType.Long
+        Me.txtNoofShare.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtNoofShare.DecimalPoint = 0
         Me.txtNoofShare.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtNoofShare.Location = New System.Drawing.Point(599, 136)
@@ -897,7 +897,7 @@ Partial Class M_Entity
         'txtTotalShare
         '
         Me.txtTotalShare.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtTotalShare.DataType = DrateTix.FMerge_NumberBox.intDataType.Long
+        Me.txtTotalShare.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtTotalShare.DecimalPoint = 0
         Me.txtTotalShare.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalShare.Location = New System.Drawing.Point(599, 112)
@@ -916,7 +916,7 @@ Partial Class M_Entity
         Me.cboEntityType.assemblyName = Nothing
         Me.cboEntityType.BackColor = System.Drawing.Color.Transparent
         Me.cboEntityType.ConnectionString = Nothing
-        Me.cboEntityType.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntityType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntityType.DecimalPoint = 0
         Me.cboEntityType.IncludeField = Nothing
         Me.cboEntityType.IncludeID = False
@@ -1126,7 +1126,7 @@ Partial Class M_Entity
         Me.cbogroup.assemblyName = Nothing
         Me.cbogroup.BackColor = System.Drawing.Color.Transparent
         Me.cbogroup.ConnectionString = Nothing
-        Me.cbogroup.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cbogroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cbogroup.DecimalPoint = 0
         Me.cbogroup.IncludeField = Nothing
         Me.cbogroup.IncludeID = False
@@ -1172,7 +1172,7 @@ Partial Class M_Entity
         'txtName
         '
         Me.txtName.BackColor = System.Drawing.Color.LightYellow
-        Me.txtName.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtName.Location = New System.Drawing.Point(189, 74)
         Me.txtName.MaxLength = 100
         Me.txtName.Name = "txtName"
@@ -1795,7 +1795,7 @@ Partial Class M_Entity
         Me.cboSOPLAsso.assemblyName = Nothing
         Me.cboSOPLAsso.BackColor = System.Drawing.Color.Transparent
         Me.cboSOPLAsso.ConnectionString = Nothing
-        Me.cboSOPLAsso.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboSOPLAsso.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSOPLAsso.DecimalPoint = 0
         Me.cboSOPLAsso.IncludeField = Nothing
         Me.cboSOPLAsso.IncludeID = False
@@ -1821,7 +1821,7 @@ Partial Class M_Entity
         Me.cboAssoSOPF.assemblyName = Nothing
         Me.cboAssoSOPF.BackColor = System.Drawing.Color.Transparent
         Me.cboAssoSOPF.ConnectionString = Nothing
-        Me.cboAssoSOPF.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboAssoSOPF.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAssoSOPF.DecimalPoint = 0
         Me.cboAssoSOPF.IncludeField = Nothing
         Me.cboAssoSOPF.IncludeID = False

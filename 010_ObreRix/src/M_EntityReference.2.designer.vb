@@ -1,5 +1,5 @@
 Partial Class M_EntityReference
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents lblDescriptionSign As System.Windows.Forms.Label
     Friend WithEvents lblCodeSign As System.Windows.Forms.Label

@@ -2,7 +2,7 @@ Imports ObreRix.FMergeBusiness
 Imports ObreRix.FMergeBusiness.clsData
 
 Partial Public Class M_EntityReference
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "      <Controls>"
 #End Region

@@ -1,5 +1,5 @@
 Partial Class M_EntityReference
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -190,7 +190,7 @@ Partial Class M_EntityReference
         Me.lblHeader.Text = "Reference Entity"
         'txtCode
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.StringNotNull
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCode.Location = New System.Drawing.Point(200, 58)
         Me.txtCode.MaxLength = 10
@@ -200,7 +200,7 @@ Partial Class M_EntityReference
         Me.txtCode.Tag = "Code"
         'txtDescription
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.StringNotNull
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDescription.Location = New System.Drawing.Point(200, 94)
         Me.txtDescription.MaxLength = 100
@@ -210,7 +210,7 @@ Partial Class M_EntityReference
         Me.txtDescription.Tag = "Description"
         'txtShortDescription
         Me.txtShortDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtShortDescription.DataType = DrateTix.FMerge_TextBox.intDataType.StringNotNull
+        Me.txtShortDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtShortDescription.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtShortDescription.Location = New System.Drawing.Point(200, 130)
         Me.txtShortDescription.MaxLength = 10
@@ -331,7 +331,7 @@ Partial Class M_EntityReference
         Me.cboCurrency.assemblyName = Nothing
         Me.cboCurrency.BackColor = System.Drawing.Color.Transparent
         Me.cboCurrency.ConnectionString = Nothing
-        Me.cboCurrency.DataType = DrateTix.FMerge_LookUp.intDataType.StringNull
+        Me.cboCurrency.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCurrency.DecimalPoint = 0
         Me.cboCurrency.IncludeField = Nothing
         Me.cboCurrency.IncludeID = False
@@ -340,7 +340,7 @@ Partial Class M_EntityReference
         Me.cboCurrency.MaxLength = Nothing
         Me.cboCurrency.Name = "cboCurrency"
         Me.cboCurrency.OrderBy = Nothing
-        Me.cboCurrency.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SingleField
+        Me.cboCurrency.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCurrency.ReturnValue = Nothing
         Me.cboCurrency.RowsPerPage = 0
         Me.cboCurrency.SetQuerry = Nothing
@@ -382,7 +382,7 @@ Partial Class M_EntityReference
         Me.cboInvestingCompanyName.assemblyName = Nothing
         Me.cboInvestingCompanyName.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestingCompanyName.ConnectionString = Nothing
-        Me.cboInvestingCompanyName.DataType = DrateTix.FMerge_LookUp.intDataType.StringNull
+        Me.cboInvestingCompanyName.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestingCompanyName.DecimalPoint = 0
         Me.cboInvestingCompanyName.Enabled = False
         Me.cboInvestingCompanyName.IncludeField = Nothing
@@ -392,7 +392,7 @@ Partial Class M_EntityReference
         Me.cboInvestingCompanyName.MaxLength = Nothing
         Me.cboInvestingCompanyName.Name = "cboInvestingCompanyName"
         Me.cboInvestingCompanyName.OrderBy = Nothing
-        Me.cboInvestingCompanyName.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SingleField
+        Me.cboInvestingCompanyName.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCompanyName.ReturnValue = Nothing
         Me.cboInvestingCompanyName.RowsPerPage = 0
         Me.cboInvestingCompanyName.SetQuerry = Nothing

@@ -326,7 +326,7 @@ Partial Class M_FinancialSetup
         '
         'txtFiscalYear
         '
-        Me.txtFiscalYear.DataType = DrateTix.FMerge_TextBox.intDataType.NoDigitNoSign
+        Me.txtFiscalYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFiscalYear.Location = New System.Drawing.Point(139, 66)
         Me.txtFiscalYear.MaxLength = 8
         Me.txtFiscalYear.Name = "txtFiscalYear"

@@ -174,7 +174,7 @@ Partial Class M_FinancialYearLock
         Me.cboYearLock.assemblyName = Nothing
         Me.cboYearLock.BackColor = System.Drawing.Color.Transparent
         Me.cboYearLock.ConnectionString = Nothing
-        Me.cboYearLock.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboYearLock.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboYearLock.DecimalPoint = 0
         Me.cboYearLock.IncludeField = Nothing
         Me.cboYearLock.IncludeID = False
@@ -183,7 +183,7 @@ Partial Class M_FinancialYearLock
         Me.cboYearLock.MaxLength = Nothing
         Me.cboYearLock.Name = "cboYearLock"
         Me.cboYearLock.OrderBy = Nothing
-        Me.cboYearLock.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboYearLock.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboYearLock.ReturnValue = Nothing
         Me.cboYearLock.RowsPerPage = 0
         Me.cboYearLock.SetQuerry = Nothing

@@ -1,7 +1,7 @@
 Imports FMergeBusiness
 
 Public Class M_FinancialYearLock
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
     Dim pclsM_FinancialYearLock As New clsM_FinancialYearLock
     Dim pclsFinancialSetup As New FMergeBusiness.clsFinancialSetup
     Dim fMdiForm As New mdiMain

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_GroupProfile
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
@@ -209,7 +209,7 @@ Partial Class M_GroupProfile
         '
         'txtGroupName
         '
-        Me.txtGroupName.DataType = DrateTix.FMerge_TextBox.intDataType.PlaneText
+        Me.txtGroupName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtGroupName.Location = New System.Drawing.Point(362, 61)
         Me.txtGroupName.Name = "txtGroupName"
         Me.txtGroupName.Size = New System.Drawing.Size(350, 20)
@@ -236,7 +236,7 @@ Partial Class M_GroupProfile
         Me.cboExchang.assemblyName = Nothing
         Me.cboExchang.BackColor = System.Drawing.Color.Transparent
         Me.cboExchang.ConnectionString = Nothing
-        Me.cboExchang.DataType = DrateTix.FMerge_LookUp.intDataType.PlaneText
+        Me.cboExchang.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboExchang.DecimalPoint = 0
         Me.cboExchang.IncludeField = Nothing
         Me.cboExchang.IncludeID = False
@@ -245,7 +245,7 @@ Partial Class M_GroupProfile
         Me.cboExchang.MaxLength = Nothing
         Me.cboExchang.Name = "cboExchang"
         Me.cboExchang.OrderBy = Nothing
-        Me.cboExchang.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Su_SyCodeMaster_Table
+        Me.cboExchang.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboExchang.ReturnValue = Nothing
         Me.cboExchang.RowsPerPage = 0
         Me.cboExchang.SetQuerry = Nothing
@@ -386,7 +386,7 @@ Partial Class M_GroupProfile
         Me.CboOpMisc.assemblyName = Nothing
         Me.CboOpMisc.BackColor = System.Drawing.Color.Transparent
         Me.CboOpMisc.ConnectionString = Nothing
-        Me.CboOpMisc.DataType = DrateTix.FMerge_LookUp.intDataType.PlaneText
+        Me.CboOpMisc.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.CboOpMisc.DecimalPoint = 0
         Me.CboOpMisc.IncludeField = Nothing
         Me.CboOpMisc.IncludeID = False
@@ -395,7 +395,7 @@ Partial Class M_GroupProfile
         Me.CboOpMisc.MaxLength = Nothing
         Me.CboOpMisc.Name = "CboOpMisc"
         Me.CboOpMisc.OrderBy = Nothing
-        Me.CboOpMisc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Su_SyCodeMaster_Table
+        Me.CboOpMisc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.CboOpMisc.ReturnValue = Nothing
         Me.CboOpMisc.RowsPerPage = 0
         Me.CboOpMisc.SetQuerry = Nothing
@@ -412,7 +412,7 @@ Partial Class M_GroupProfile
         Me.cboRealised.assemblyName = Nothing
         Me.cboRealised.BackColor = System.Drawing.Color.Transparent
         Me.cboRealised.ConnectionString = Nothing
-        Me.cboRealised.DataType = DrateTix.FMerge_LookUp.intDataType.PlaneText
+        Me.cboRealised.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRealised.DecimalPoint = 0
         Me.cboRealised.IncludeField = Nothing
         Me.cboRealised.IncludeID = False
@@ -421,7 +421,7 @@ Partial Class M_GroupProfile
         Me.cboRealised.MaxLength = Nothing
         Me.cboRealised.Name = "cboRealised"
         Me.cboRealised.OrderBy = Nothing
-        Me.cboRealised.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Su_SyCodeMaster_Table
+        Me.cboRealised.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRealised.ReturnValue = Nothing
         Me.cboRealised.RowsPerPage = 0
         Me.cboRealised.SetQuerry = Nothing
@@ -450,7 +450,7 @@ Partial Class M_GroupProfile
         Me.cboAcqCurProfitLossAcc.assemblyName = Nothing
         Me.cboAcqCurProfitLossAcc.BackColor = System.Drawing.Color.Transparent
         Me.cboAcqCurProfitLossAcc.ConnectionString = Nothing
-        Me.cboAcqCurProfitLossAcc.DataType = DrateTix.FMerge_LookUp.intDataType.PlaneText
+        Me.cboAcqCurProfitLossAcc.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAcqCurProfitLossAcc.DecimalPoint = 0
         Me.cboAcqCurProfitLossAcc.IncludeField = Nothing
         Me.cboAcqCurProfitLossAcc.IncludeID = False
@@ -459,7 +459,7 @@ Partial Class M_GroupProfile
         Me.cboAcqCurProfitLossAcc.MaxLength = Nothing
         Me.cboAcqCurProfitLossAcc.Name = "cboAcqCurProfitLossAcc"
         Me.cboAcqCurProfitLossAcc.OrderBy = Nothing
-        Me.cboAcqCurProfitLossAcc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Su_SyCodeMaster_Table
+        Me.cboAcqCurProfitLossAcc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAcqCurProfitLossAcc.ReturnValue = Nothing
         Me.cboAcqCurProfitLossAcc.RowsPerPage = 0
         Me.cboAcqCurProfitLossAcc.SetQuerry = Nothing
@@ -488,7 +488,7 @@ Partial Class M_GroupProfile
         Me.cboExchange.assemblyName = Nothing
         Me.cboExchange.BackColor = System.Drawing.Color.Transparent
         Me.cboExchange.ConnectionString = Nothing
-        Me.cboExchange.DataType = DrateTix.FMerge_LookUp.intDataType.PlaneText
+        Me.cboExchange.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboExchange.DecimalPoint = 0
         Me.cboExchange.IncludeField = Nothing
         Me.cboExchange.IncludeID = False
@@ -497,7 +497,7 @@ Partial Class M_GroupProfile
         Me.cboExchange.MaxLength = Nothing
         Me.cboExchange.Name = "cboExchange"
         Me.cboExchange.OrderBy = Nothing
-        Me.cboExchange.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Su_SyCodeMaster_Table
+        Me.cboExchange.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboExchange.ReturnValue = Nothing
         Me.cboExchange.RowsPerPage = 0
         Me.cboExchange.SetQuerry = Nothing
@@ -534,7 +534,7 @@ Partial Class M_GroupProfile
         Me.cboCurrency.assemblyName = Nothing
         Me.cboCurrency.BackColor = System.Drawing.Color.Transparent
         Me.cboCurrency.ConnectionString = Nothing
-        Me.cboCurrency.DataType = DrateTix.FMerge_LookUp.intDataType.PlaneText
+        Me.cboCurrency.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCurrency.DecimalPoint = 0
         Me.cboCurrency.IncludeField = Nothing
         Me.cboCurrency.IncludeID = False
@@ -543,7 +543,7 @@ Partial Class M_GroupProfile
         Me.cboCurrency.MaxLength = Nothing
         Me.cboCurrency.Name = "cboCurrency"
         Me.cboCurrency.OrderBy = Nothing
-        Me.cboCurrency.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Su_SyCodeMaster_Table
+        Me.cboCurrency.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCurrency.ReturnValue = Nothing
         Me.cboCurrency.RowsPerPage = 0
         Me.cboCurrency.SetQuerry = Nothing
@@ -560,7 +560,7 @@ Partial Class M_GroupProfile
         Me.cboMiscAcc.assemblyName = Nothing
         Me.cboMiscAcc.BackColor = System.Drawing.Color.Transparent
         Me.cboMiscAcc.ConnectionString = Nothing
-        Me.cboMiscAcc.DataType = DrateTix.FMerge_LookUp.intDataType.PlaneText
+        Me.cboMiscAcc.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMiscAcc.DecimalPoint = 0
         Me.cboMiscAcc.IncludeField = Nothing
         Me.cboMiscAcc.IncludeID = False
@@ -569,7 +569,7 @@ Partial Class M_GroupProfile
         Me.cboMiscAcc.MaxLength = Nothing
         Me.cboMiscAcc.Name = "cboMiscAcc"
         Me.cboMiscAcc.OrderBy = Nothing
-        Me.cboMiscAcc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Su_SyCodeMaster_Table
+        Me.cboMiscAcc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMiscAcc.ReturnValue = Nothing
         Me.cboMiscAcc.RowsPerPage = 0
         Me.cboMiscAcc.SetQuerry = Nothing
@@ -587,7 +587,7 @@ Partial Class M_GroupProfile
         Me.cboCurProfitLossAcc.assemblyName = Nothing
         Me.cboCurProfitLossAcc.BackColor = System.Drawing.Color.Transparent
         Me.cboCurProfitLossAcc.ConnectionString = Nothing
-        Me.cboCurProfitLossAcc.DataType = DrateTix.FMerge_LookUp.intDataType.PlaneText
+        Me.cboCurProfitLossAcc.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCurProfitLossAcc.DecimalPoint = 0
         Me.cboCurProfitLossAcc.IncludeField = Nothing
         Me.cboCurProfitLossAcc.IncludeID = False
@@ -596,7 +596,7 @@ Partial Class M_GroupProfile
         Me.cboCurProfitLossAcc.MaxLength = Nothing
         Me.cboCurProfitLossAcc.Name = "cboCurProfitLossAcc"
         Me.cboCurProfitLossAcc.OrderBy = Nothing
-        Me.cboCurProfitLossAcc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Su_SyCodeMaster_Table
+        Me.cboCurProfitLossAcc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCurProfitLossAcc.ReturnValue = Nothing
         Me.cboCurProfitLossAcc.RowsPerPage = 0
         Me.cboCurProfitLossAcc.SetQuerry = Nothing
@@ -614,7 +614,7 @@ Partial Class M_GroupProfile
         Me.cboRetainEarningAcc.assemblyName = Nothing
         Me.cboRetainEarningAcc.BackColor = System.Drawing.Color.Transparent
         Me.cboRetainEarningAcc.ConnectionString = Nothing
-        Me.cboRetainEarningAcc.DataType = DrateTix.FMerge_LookUp.intDataType.PlaneText
+        Me.cboRetainEarningAcc.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRetainEarningAcc.DecimalPoint = 0
         Me.cboRetainEarningAcc.IncludeField = Nothing
         Me.cboRetainEarningAcc.IncludeID = False
@@ -623,7 +623,7 @@ Partial Class M_GroupProfile
         Me.cboRetainEarningAcc.MaxLength = Nothing
         Me.cboRetainEarningAcc.Name = "cboRetainEarningAcc"
         Me.cboRetainEarningAcc.OrderBy = Nothing
-        Me.cboRetainEarningAcc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Su_SyCodeMaster_Table
+        Me.cboRetainEarningAcc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRetainEarningAcc.ReturnValue = Nothing
         Me.cboRetainEarningAcc.RowsPerPage = 0
         Me.cboRetainEarningAcc.SetQuerry = Nothing
@@ -761,7 +761,7 @@ Partial Class M_GroupProfile
         '
         'txtFaxNo
         '
-        Me.txtFaxNo.DataType = DrateTix.FMerge_TextBox.intDataType.PlaneText
+        Me.txtFaxNo.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFaxNo.Location = New System.Drawing.Point(157, 128)
         Me.txtFaxNo.Name = "txtFaxNo"
         Me.txtFaxNo.Size = New System.Drawing.Size(197, 20)
@@ -781,7 +781,7 @@ Partial Class M_GroupProfile
         '
         'txtTelephoneNo
         '
-        Me.txtTelephoneNo.DataType = DrateTix.FMerge_TextBox.intDataType.PlaneText
+        Me.txtTelephoneNo.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTelephoneNo.Location = New System.Drawing.Point(157, 99)
         Me.txtTelephoneNo.Name = "txtTelephoneNo"
         Me.txtTelephoneNo.Size = New System.Drawing.Size(197, 20)
@@ -801,7 +801,7 @@ Partial Class M_GroupProfile
         '
         'txtAddress
         '
-        Me.txtAddress.DataType = DrateTix.FMerge_TextBox.intDataType.PlaneText
+        Me.txtAddress.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAddress.Location = New System.Drawing.Point(157, 28)
         Me.txtAddress.Multiline = True
         Me.txtAddress.Name = "txtAddress"
@@ -851,7 +851,7 @@ Partial Class M_GroupProfile
         '
         'txtFinancialController
         '
-        Me.txtFinancialController.DataType = DrateTix.FMerge_TextBox.intDataType.PlaneText
+        Me.txtFinancialController.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFinancialController.Location = New System.Drawing.Point(158, 24)
         Me.txtFinancialController.Name = "txtFinancialController"
         Me.txtFinancialController.Size = New System.Drawing.Size(315, 21)
@@ -871,7 +871,7 @@ Partial Class M_GroupProfile
         '
         'txtAccountExecutive
         '
-        Me.txtAccountExecutive.DataType = DrateTix.FMerge_TextBox.intDataType.PlaneText
+        Me.txtAccountExecutive.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAccountExecutive.Location = New System.Drawing.Point(158, 78)
         Me.txtAccountExecutive.Name = "txtAccountExecutive"
         Me.txtAccountExecutive.Size = New System.Drawing.Size(315, 21)
@@ -891,7 +891,7 @@ Partial Class M_GroupProfile
         '
         'txtAccountantInCharge
         '
-        Me.txtAccountantInCharge.DataType = DrateTix.FMerge_TextBox.intDataType.PlaneText
+        Me.txtAccountantInCharge.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAccountantInCharge.Location = New System.Drawing.Point(158, 51)
         Me.txtAccountantInCharge.Name = "txtAccountantInCharge"
         Me.txtAccountantInCharge.Size = New System.Drawing.Size(315, 21)
@@ -958,7 +958,7 @@ Partial Class M_GroupProfile
         Me.cboTaxAssociate.assemblyName = Nothing
         Me.cboTaxAssociate.BackColor = System.Drawing.Color.Transparent
         Me.cboTaxAssociate.ConnectionString = Nothing
-        Me.cboTaxAssociate.DataType = DrateTix.FMerge_LookUp.intDataType.PlaneText
+        Me.cboTaxAssociate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTaxAssociate.DecimalPoint = 0
         Me.cboTaxAssociate.IncludeField = Nothing
         Me.cboTaxAssociate.IncludeID = False
@@ -967,7 +967,7 @@ Partial Class M_GroupProfile
         Me.cboTaxAssociate.MaxLength = Nothing
         Me.cboTaxAssociate.Name = "cboTaxAssociate"
         Me.cboTaxAssociate.OrderBy = Nothing
-        Me.cboTaxAssociate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Su_SyCodeMaster_Table
+        Me.cboTaxAssociate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTaxAssociate.ReturnValue = Nothing
         Me.cboTaxAssociate.RowsPerPage = 0
         Me.cboTaxAssociate.SetQuerry = Nothing
@@ -996,7 +996,7 @@ Partial Class M_GroupProfile
         Me.cboAssociateCredit.assemblyName = Nothing
         Me.cboAssociateCredit.BackColor = System.Drawing.Color.Transparent
         Me.cboAssociateCredit.ConnectionString = Nothing
-        Me.cboAssociateCredit.DataType = DrateTix.FMerge_LookUp.intDataType.PlaneText
+        Me.cboAssociateCredit.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAssociateCredit.DecimalPoint = 0
         Me.cboAssociateCredit.IncludeField = Nothing
         Me.cboAssociateCredit.IncludeID = False
@@ -1005,7 +1005,7 @@ Partial Class M_GroupProfile
         Me.cboAssociateCredit.MaxLength = Nothing
         Me.cboAssociateCredit.Name = "cboAssociateCredit"
         Me.cboAssociateCredit.OrderBy = Nothing
-        Me.cboAssociateCredit.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Su_SyCodeMaster_Table
+        Me.cboAssociateCredit.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAssociateCredit.ReturnValue = Nothing
         Me.cboAssociateCredit.RowsPerPage = 0
         Me.cboAssociateCredit.SetQuerry = Nothing
@@ -1023,7 +1023,7 @@ Partial Class M_GroupProfile
         Me.cboAsscociateDebit.assemblyName = Nothing
         Me.cboAsscociateDebit.BackColor = System.Drawing.Color.Transparent
         Me.cboAsscociateDebit.ConnectionString = Nothing
-        Me.cboAsscociateDebit.DataType = DrateTix.FMerge_LookUp.intDataType.PlaneText
+        Me.cboAsscociateDebit.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAsscociateDebit.DecimalPoint = 0
         Me.cboAsscociateDebit.IncludeField = Nothing
         Me.cboAsscociateDebit.IncludeID = False
@@ -1032,7 +1032,7 @@ Partial Class M_GroupProfile
         Me.cboAsscociateDebit.MaxLength = Nothing
         Me.cboAsscociateDebit.Name = "cboAsscociateDebit"
         Me.cboAsscociateDebit.OrderBy = Nothing
-        Me.cboAsscociateDebit.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Su_SyCodeMaster_Table
+        Me.cboAsscociateDebit.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAsscociateDebit.ReturnValue = Nothing
         Me.cboAsscociateDebit.RowsPerPage = 0
         Me.cboAsscociateDebit.SetQuerry = Nothing
@@ -1174,7 +1174,7 @@ Partial Class M_GroupProfile
         '
         Me.txtMaxEntityAllow.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtMaxEntityAllow.BackColor = System.Drawing.Color.White
-        Me.txtMaxEntityAllow.DataType = DrateTix.FMerge_NumberBox.intDataType.ZeroToNine_NoNegative
+        Me.txtMaxEntityAllow.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtMaxEntityAllow.DecimalPoint = 0
         Me.txtMaxEntityAllow.Enabled = False
         Me.txtMaxEntityAllow.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1191,7 +1191,7 @@ Partial Class M_GroupProfile
         '
         Me.txtAvailableEntity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtAvailableEntity.BackColor = System.Drawing.Color.White
-        Me.txtAvailableEntity.DataType = DrateTix.FMerge_NumberBox.intDataType.ZeroToNine_NoNegative
+        Me.txtAvailableEntity.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtAvailableEntity.DecimalPoint = 0
         Me.txtAvailableEntity.Enabled = False
         Me.txtAvailableEntity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1230,7 +1230,7 @@ Partial Class M_GroupProfile
         '
         Me.txtEntityUsed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtEntityUsed.BackColor = System.Drawing.Color.White
-        Me.txtEntityUsed.DataType = DrateTix.FMerge_NumberBox.intDataType.ZeroToNine_NoNegative
+        Me.txtEntityUsed.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtEntityUsed.DecimalPoint = 0
         Me.txtEntityUsed.Enabled = False
         Me.txtEntityUsed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

@@ -77,7 +77,7 @@ Partial Class M_GroupProfile_CFProfDiscOps
         '
         'txtGroupName
         '
-        Me.txtGroupName.DataType = DrateTix.FMerge_TextBox.intDataType.StringUnrestrict
+        Me.txtGroupName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtGroupName.Location = New System.Drawing.Point(234, 65)
         Me.txtGroupName.Name = "txtGroupName"
         Me.txtGroupName.Size = New System.Drawing.Size(400, 20)

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_GroupProfile_JVEquity
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -143,7 +143,7 @@ Partial Class M_GroupProfile_JVEquity
         Me.cboTaxJVEquity.MaxLength = Nothing
         Me.cboTaxJVEquity.Name = "cboTaxJVEquity"
         Me.cboTaxJVEquity.OrderBy = Nothing
-        Me.cboTaxJVEquity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Fin
+        Me.cboTaxJVEquity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTaxJVEquity.ReturnValue = Nothing
         Me.cboTaxJVEquity.RowsPerPage = 0
         Me.cboTaxJVEquity.SetQuerry = Nothing
@@ -181,7 +181,7 @@ Partial Class M_GroupProfile_JVEquity
         Me.cboPnlJvEquity.MaxLength = Nothing
         Me.cboPnlJvEquity.Name = "cboPnlJvEquity"
         Me.cboPnlJvEquity.OrderBy = Nothing
-        Me.cboPnlJvEquity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Fin
+        Me.cboPnlJvEquity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPnlJvEquity.ReturnValue = Nothing
         Me.cboPnlJvEquity.RowsPerPage = 0
         Me.cboPnlJvEquity.SetQuerry = Nothing
@@ -208,7 +208,7 @@ Partial Class M_GroupProfile_JVEquity
         Me.cboInvestmentJVEquity.MaxLength = Nothing
         Me.cboInvestmentJVEquity.Name = "cboInvestmentJVEquity"
         Me.cboInvestmentJVEquity.OrderBy = Nothing
-        Me.cboInvestmentJVEquity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Fin
+        Me.cboInvestmentJVEquity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestmentJVEquity.ReturnValue = Nothing
         Me.cboInvestmentJVEquity.RowsPerPage = 0
         Me.cboInvestmentJVEquity.SetQuerry = Nothing

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_Industries
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -150,7 +150,7 @@ Partial Class M_Industries
         'txtIndustryCode
         '
         Me.txtIndustryCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtIndustryCode.DataType = DrateTix.FMerge_TextBox.intDataType.sString
+        Me.txtIndustryCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtIndustryCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtIndustryCode.Location = New System.Drawing.Point(152, 78)
         Me.txtIndustryCode.MaxLength = 10
@@ -162,7 +162,7 @@ Partial Class M_Industries
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.sString
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDescription.Location = New System.Drawing.Point(152, 111)
         Me.txtDescription.MaxLength = 100

@@ -194,7 +194,7 @@ Partial Class M_IndustryGroup
         'txtIndustryGroupCode
         '
         Me.txtIndustryGroupCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtIndustryGroupCode.DataType = DrateTix.FMerge_TextBox.intDataType.NotInteger
+        Me.txtIndustryGroupCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtIndustryGroupCode.Location = New System.Drawing.Point(204, 57)
         Me.txtIndustryGroupCode.MaxLength = 8
         Me.txtIndustryGroupCode.Name = "txtIndustryGroupCode"
@@ -215,7 +215,7 @@ Partial Class M_IndustryGroup
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.NotInteger
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(204, 91)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_IndustryMainGroup
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -191,7 +191,7 @@ Partial Class M_IndustryMainGroup
         'txtIndustryGroupCode
         '
         Me.txtIndustryGroupCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtIndustryGroupCode.DataType = DrateTix.FMerge_TextBox.intDataType.CharacterT
+        Me.txtIndustryGroupCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtIndustryGroupCode.Location = New System.Drawing.Point(221, 81)
         Me.txtIndustryGroupCode.MaxLength = 8
         Me.txtIndustryGroupCode.Name = "txtIndustryGroupCode"
@@ -212,7 +212,7 @@ Partial Class M_IndustryMainGroup
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.CharacterT
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(221, 115)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

@@ -193,7 +193,7 @@ Partial Class M_Industry_Transfer
         Me.cboFromIndustry.assemblyName = Nothing
         Me.cboFromIndustry.BackColor = System.Drawing.Color.Transparent
         Me.cboFromIndustry.ConnectionString = Nothing
-        Me.cboFromIndustry.DataType = DrateTix.FMerge_LookUp.intDataType.dtInteger
+        Me.cboFromIndustry.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromIndustry.DecimalPoint = 0
         Me.cboFromIndustry.IncludeField = Nothing
         Me.cboFromIndustry.IncludeID = False
@@ -201,7 +201,7 @@ Partial Class M_Industry_Transfer
         Me.cboFromIndustry.MaxLength = Nothing
         Me.cboFromIndustry.Name = "cboFromIndustry"
         Me.cboFromIndustry.OrderBy = Nothing
-        Me.cboFromIndustry.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboFromIndustry.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromIndustry.ReturnValue = Nothing
         Me.cboFromIndustry.RowsPerPage = 0
         Me.cboFromIndustry.SetQuerry = Nothing
@@ -218,7 +218,7 @@ Partial Class M_Industry_Transfer
         Me.cboToIndustry.assemblyName = Nothing
         Me.cboToIndustry.BackColor = System.Drawing.Color.Transparent
         Me.cboToIndustry.ConnectionString = Nothing
-        Me.cboToIndustry.DataType = DrateTix.FMerge_LookUp.intDataType.dtInteger
+        Me.cboToIndustry.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToIndustry.DecimalPoint = 0
         Me.cboToIndustry.IncludeField = Nothing
         Me.cboToIndustry.IncludeID = False
@@ -226,7 +226,7 @@ Partial Class M_Industry_Transfer
         Me.cboToIndustry.MaxLength = Nothing
         Me.cboToIndustry.Name = "cboToIndustry"
         Me.cboToIndustry.OrderBy = Nothing
-        Me.cboToIndustry.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboToIndustry.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToIndustry.ReturnValue = Nothing
         Me.cboToIndustry.RowsPerPage = 0
         Me.cboToIndustry.SetQuerry = Nothing

@@ -121,7 +121,7 @@ Partial Class M_JournalMaster
         'txtPrefix
         '
         Me.txtPrefix.BackColor = System.Drawing.Color.LightYellow
-        Me.txtPrefix.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumericSpecial
+        Me.txtPrefix.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPrefix.Location = New System.Drawing.Point(197, 116)
         Me.txtPrefix.MaxLength = 20
         Me.txtPrefix.Name = "txtPrefix"
@@ -147,7 +147,7 @@ Partial Class M_JournalMaster
         Me.cboJournalType.assemblyName = Nothing
         Me.cboJournalType.BackColor = System.Drawing.Color.Transparent
         Me.cboJournalType.ConnectionString = Nothing
-        Me.cboJournalType.DataType = DrateTix.FMerge_LookUp.intDataType.NumericOnly
+        Me.cboJournalType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboJournalType.DecimalPoint = 0
         Me.cboJournalType.IncludeField = Nothing
         Me.cboJournalType.IncludeID = False
@@ -156,7 +156,7 @@ Partial Class M_JournalMaster
         Me.cboJournalType.MaxLength = Nothing
         Me.cboJournalType.Name = "cboJournalType"
         Me.cboJournalType.OrderBy = Nothing
-        Me.cboJournalType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.AllCode
+        Me.cboJournalType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboJournalType.ReturnValue = Nothing
         Me.cboJournalType.RowsPerPage = 0
         Me.cboJournalType.SetQuerry = Nothing
@@ -209,8 +209,8 @@ Partial Class M_JournalMaster
         '
         'txtRunningNo
         '
-        Me.txtRunningNo.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllDisAllowed
-        Me.txtRunningNo.DataType = DrateTix.FMerge_NumberBox.intDataType.NumericOnly
+        Me.txtRunningNo.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtRunningNo.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtRunningNo.DecimalPoint = 0
         Me.txtRunningNo.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRunningNo.Location = New System.Drawing.Point(197, 149)

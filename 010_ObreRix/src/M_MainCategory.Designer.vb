@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_MainCategory
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -86,7 +86,7 @@ Partial Class M_MainCategory
         'txtMainCategoryCode
         '
         Me.txtMainCategoryCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtMainCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.StringInterger
+        Me.txtMainCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtMainCategoryCode.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtMainCategoryCode.Location = New System.Drawing.Point(191, 75)
         Me.txtMainCategoryCode.MaxLength = 20
@@ -140,7 +140,7 @@ Partial Class M_MainCategory
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.StringInterger
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(191, 109)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

@@ -67,7 +67,7 @@ Partial Class M_PasswordVerification
         '
         'txtConfirmPassword
         '
-        Me.txtConfirmPassword.DataType = DrateTix.FMerge_TextBox.intDataType.NullText
+        Me.txtConfirmPassword.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtConfirmPassword.Location = New System.Drawing.Point(121, 45)
         Me.txtConfirmPassword.Name = "txtConfirmPassword"
         Me.txtConfirmPassword.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
@@ -76,7 +76,7 @@ Partial Class M_PasswordVerification
         '
         'txtPassword
         '
-        Me.txtPassword.DataType = DrateTix.FMerge_TextBox.intDataType.NullText
+        Me.txtPassword.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPassword.Location = New System.Drawing.Point(121, 12)
         Me.txtPassword.Name = "txtPassword"
         Me.txtPassword.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_Region
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -148,7 +148,7 @@ Partial Class M_Region
         'txtRegionCode
         '
         Me.txtRegionCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtRegionCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtRegionCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRegionCode.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtRegionCode.Location = New System.Drawing.Point(183, 82)
         Me.txtRegionCode.MaxLength = 8
@@ -201,7 +201,7 @@ Partial Class M_Region
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(183, 111)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

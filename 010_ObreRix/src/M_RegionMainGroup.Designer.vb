@@ -192,7 +192,7 @@ Partial Class M_RegionMainGroup
         'txtRegionCode
         '
         Me.txtRegionCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtRegionCode.DataType = DrateTix.FMerge_TextBox.intDataType.All_Value
+        Me.txtRegionCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRegionCode.Location = New System.Drawing.Point(181, 91)
         Me.txtRegionCode.MaxLength = 8
         Me.txtRegionCode.Name = "txtRegionCode"
@@ -244,7 +244,7 @@ Partial Class M_RegionMainGroup
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.All_Value
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(181, 122)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

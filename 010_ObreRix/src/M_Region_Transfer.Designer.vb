@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_Region_Transfer
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -202,7 +202,7 @@ Partial Class M_Region_Transfer
         Me.cboFromRegion.assemblyName = Nothing
         Me.cboFromRegion.BackColor = System.Drawing.Color.Transparent
         Me.cboFromRegion.ConnectionString = Nothing
-        Me.cboFromRegion.DataType = DrateTix.FMerge_LookUp.intDataType.LCHAR
+        Me.cboFromRegion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromRegion.DecimalPoint = 0
         Me.cboFromRegion.IncludeField = Nothing
         Me.cboFromRegion.IncludeID = False
@@ -210,7 +210,7 @@ Partial Class M_Region_Transfer
         Me.cboFromRegion.MaxLength = Nothing
         Me.cboFromRegion.Name = "cboFromRegion"
         Me.cboFromRegion.OrderBy = Nothing
-        Me.cboFromRegion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboFromRegion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromRegion.ReturnValue = Nothing
         Me.cboFromRegion.RowsPerPage = 0
         Me.cboFromRegion.SetQuerry = Nothing
@@ -227,7 +227,7 @@ Partial Class M_Region_Transfer
         Me.cboToRegion.assemblyName = Nothing
         Me.cboToRegion.BackColor = System.Drawing.Color.Transparent
         Me.cboToRegion.ConnectionString = Nothing
-        Me.cboToRegion.DataType = DrateTix.FMerge_LookUp.intDataType.LCHAR
+        Me.cboToRegion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToRegion.DecimalPoint = 0
         Me.cboToRegion.IncludeField = Nothing
         Me.cboToRegion.IncludeID = False
@@ -235,7 +235,7 @@ Partial Class M_Region_Transfer
         Me.cboToRegion.MaxLength = Nothing
         Me.cboToRegion.Name = "cboToRegion"
         Me.cboToRegion.OrderBy = Nothing
-        Me.cboToRegion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboToRegion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToRegion.ReturnValue = Nothing
         Me.cboToRegion.RowsPerPage = 0
         Me.cboToRegion.SetQuerry = Nothing

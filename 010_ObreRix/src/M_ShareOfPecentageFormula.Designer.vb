@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_ShareOfPecentageFormula
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -318,7 +318,7 @@ Partial Class M_ShareOfPecentageFormula
         Me.cboEntityBetween.assemblyName = Nothing
         Me.cboEntityBetween.BackColor = System.Drawing.Color.Transparent
         Me.cboEntityBetween.ConnectionString = Nothing
-        Me.cboEntityBetween.DataType = DrateTix.FMerge_LookUp.intDataType.gc_strAlphaNumeric
+        Me.cboEntityBetween.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntityBetween.DecimalPoint = 0
         Me.cboEntityBetween.IncludeField = Nothing
         Me.cboEntityBetween.IncludeID = False
@@ -327,7 +327,7 @@ Partial Class M_ShareOfPecentageFormula
         Me.cboEntityBetween.MaxLength = Nothing
         Me.cboEntityBetween.Name = "cboEntityBetween"
         Me.cboEntityBetween.OrderBy = Nothing
-        Me.cboEntityBetween.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.gc_intStandardQuerry
+        Me.cboEntityBetween.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntityBetween.ReturnValue = Nothing
         Me.cboEntityBetween.RowsPerPage = 0
         Me.cboEntityBetween.SetQuerry = Nothing
@@ -366,7 +366,7 @@ Partial Class M_ShareOfPecentageFormula
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.gc_strAlphaNumeric
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -375,7 +375,7 @@ Partial Class M_ShareOfPecentageFormula
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.gc_intStandardQuerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -392,7 +392,7 @@ Partial Class M_ShareOfPecentageFormula
         Me.cboInvCo.assemblyName = Nothing
         Me.cboInvCo.BackColor = System.Drawing.Color.Transparent
         Me.cboInvCo.ConnectionString = Nothing
-        Me.cboInvCo.DataType = DrateTix.FMerge_LookUp.intDataType.gc_strAlphaNumeric
+        Me.cboInvCo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvCo.DecimalPoint = 0
         Me.cboInvCo.IncludeField = Nothing
         Me.cboInvCo.IncludeID = False
@@ -401,7 +401,7 @@ Partial Class M_ShareOfPecentageFormula
         Me.cboInvCo.MaxLength = Nothing
         Me.cboInvCo.Name = "cboInvCo"
         Me.cboInvCo.OrderBy = Nothing
-        Me.cboInvCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.gc_intStandardQuerry
+        Me.cboInvCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvCo.ReturnValue = Nothing
         Me.cboInvCo.RowsPerPage = 0
         Me.cboInvCo.SetQuerry = Nothing
@@ -442,7 +442,7 @@ Partial Class M_ShareOfPecentageFormula
         '
         'txtDescription
         '
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.gc_strAlphaNumeric
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(176, 52)
         Me.txtDescription.Name = "txtDescription"
         Me.txtDescription.Size = New System.Drawing.Size(290, 20)
@@ -561,8 +561,8 @@ Partial Class M_ShareOfPecentageFormula
         '
         'numP1
         '
-        Me.numP1.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.gc_intNegativeYes
-        Me.numP1.DataType = DrateTix.FMerge_NumberBox.intDataType.gc_intPercentage
+        Me.numP1.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numP1.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numP1.DecimalPoint = 12
         Me.numP1.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numP1.Location = New System.Drawing.Point(106, 480)
@@ -611,9 +611,9 @@ Partial Class M_ShareOfPecentageFormula
         '
         'numP2
         '
-        Me.numP2.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.gc_intNegativeNo
+        Me.numP2.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numP2.BackColor = System.Drawing.Color.Gainsboro
-        Me.numP2.DataType = DrateTix.FMerge_NumberBox.intDataType.gc_intPercentage
+        Me.numP2.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numP2.DecimalPoint = 12
         Me.numP2.Enabled = False
         Me.numP2.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -636,9 +636,9 @@ Partial Class M_ShareOfPecentageFormula
         '
         'numP3
         '
-        Me.numP3.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.gc_intNegativeNo
+        Me.numP3.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numP3.BackColor = System.Drawing.Color.Gainsboro
-        Me.numP3.DataType = DrateTix.FMerge_NumberBox.intDataType.gc_intPercentage
+        Me.numP3.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numP3.DecimalPoint = 12
         Me.numP3.Enabled = False
         Me.numP3.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -750,7 +750,7 @@ Partial Class M_ShareOfPecentageFormula
         Me.cboRelationship.assemblyName = Nothing
         Me.cboRelationship.BackColor = System.Drawing.Color.Transparent
         Me.cboRelationship.ConnectionString = Nothing
-        Me.cboRelationship.DataType = DrateTix.FMerge_LookUp.intDataType.gc_strAlphaNumeric
+        Me.cboRelationship.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRelationship.DecimalPoint = 0
         Me.cboRelationship.IncludeField = Nothing
         Me.cboRelationship.IncludeID = False
@@ -759,7 +759,7 @@ Partial Class M_ShareOfPecentageFormula
         Me.cboRelationship.MaxLength = Nothing
         Me.cboRelationship.Name = "cboRelationship"
         Me.cboRelationship.OrderBy = Nothing
-        Me.cboRelationship.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.gc_intStandardQuerry
+        Me.cboRelationship.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRelationship.ReturnValue = Nothing
         Me.cboRelationship.RowsPerPage = 0
         Me.cboRelationship.SetQuerry = Nothing

@@ -130,7 +130,7 @@ Partial Class M_SubCategory
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(185, 130)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -229,7 +229,7 @@ Partial Class M_SubCategory
         Me.cboMainCategory.assemblyName = ""
         Me.cboMainCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboMainCategory.ConnectionString = Nothing
-        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMainCategory.DecimalPoint = 0
         Me.cboMainCategory.IncludeField = Nothing
         Me.cboMainCategory.IncludeID = False
@@ -238,7 +238,7 @@ Partial Class M_SubCategory
         Me.cboMainCategory.MaxLength = Nothing
         Me.cboMainCategory.Name = "cboMainCategory"
         Me.cboMainCategory.OrderBy = Nothing
-        Me.cboMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMainCategory.ReturnValue = Nothing
         Me.cboMainCategory.RowsPerPage = 0
         Me.cboMainCategory.SetQuerry = Nothing
@@ -251,7 +251,7 @@ Partial Class M_SubCategory
         'txtSubCategoryCode
         '
         Me.txtSubCategoryCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtSubCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtSubCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtSubCategoryCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSubCategoryCode.Location = New System.Drawing.Point(185, 93)
         Me.txtSubCategoryCode.MaxLength = 10

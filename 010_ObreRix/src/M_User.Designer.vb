@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_User
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -95,7 +95,7 @@ Partial Class M_User
         'txtRepassword
         '
         Me.txtRepassword.BackColor = System.Drawing.Color.White
-        Me.txtRepassword.DataType = DrateTix.FMerge_TextBox.intDataType.TypeText
+        Me.txtRepassword.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRepassword.Location = New System.Drawing.Point(172, 155)
         Me.txtRepassword.Name = "txtRepassword"
         Me.txtRepassword.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
@@ -115,7 +115,7 @@ Partial Class M_User
         'txtPassword
         '
         Me.txtPassword.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtPassword.DataType = DrateTix.FMerge_TextBox.intDataType.TypeText
+        Me.txtPassword.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPassword.Location = New System.Drawing.Point(172, 122)
         Me.txtPassword.Name = "txtPassword"
         Me.txtPassword.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
@@ -126,7 +126,7 @@ Partial Class M_User
         'txtUserName
         '
         Me.txtUserName.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtUserName.DataType = DrateTix.FMerge_TextBox.intDataType.TypeText
+        Me.txtUserName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtUserName.Location = New System.Drawing.Point(172, 89)
         Me.txtUserName.Name = "txtUserName"
         Me.txtUserName.Size = New System.Drawing.Size(201, 20)
@@ -136,7 +136,7 @@ Partial Class M_User
         'txtUserId
         '
         Me.txtUserId.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtUserId.DataType = DrateTix.FMerge_TextBox.intDataType.TypeText
+        Me.txtUserId.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtUserId.Location = New System.Drawing.Point(172, 56)
         Me.txtUserId.Name = "txtUserId"
         Me.txtUserId.Size = New System.Drawing.Size(201, 20)

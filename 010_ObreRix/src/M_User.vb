@@ -4,7 +4,7 @@ Imports DrateTix.FMerge_DataGridView_Ext
 
 Public Class M_User
 
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
 
 #Region "Variable Declaration"

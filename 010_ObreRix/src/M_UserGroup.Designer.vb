@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_UserGroup
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -165,7 +165,7 @@ Partial Class M_UserGroup
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.strType
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(146, 116)
         Me.txtDescription.Name = "txtDescription"
         Me.txtDescription.Size = New System.Drawing.Size(185, 20)
@@ -175,7 +175,7 @@ Partial Class M_UserGroup
         'txtGroupName
         '
         Me.txtGroupName.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtGroupName.DataType = DrateTix.FMerge_TextBox.intDataType.strType
+        Me.txtGroupName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtGroupName.Location = New System.Drawing.Point(146, 88)
         Me.txtGroupName.Name = "txtGroupName"
         Me.txtGroupName.Size = New System.Drawing.Size(147, 20)

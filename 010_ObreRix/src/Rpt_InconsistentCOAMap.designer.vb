@@ -127,7 +127,7 @@ Partial Class Rpt_InconsistentCOAMap
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.ConString
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -136,7 +136,7 @@ Partial Class Rpt_InconsistentCOAMap
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QueryString
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -177,7 +177,7 @@ Partial Class Rpt_InconsistentCOAMap
         Me.cboFromYear.assemblyName = Nothing
         Me.cboFromYear.BackColor = System.Drawing.Color.Transparent
         Me.cboFromYear.ConnectionString = Nothing
-        Me.cboFromYear.DataType = DrateTix.FMerge_LookUp.intDataType.ConString
+        Me.cboFromYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromYear.DecimalPoint = 0
         Me.cboFromYear.IncludeField = Nothing
         Me.cboFromYear.IncludeID = False
@@ -186,7 +186,7 @@ Partial Class Rpt_InconsistentCOAMap
         Me.cboFromYear.MaxLength = Nothing
         Me.cboFromYear.Name = "cboFromYear"
         Me.cboFromYear.OrderBy = Nothing
-        Me.cboFromYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QueryString
+        Me.cboFromYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromYear.ReturnValue = Nothing
         Me.cboFromYear.RowsPerPage = 0
         Me.cboFromYear.SetQuerry = Nothing
@@ -214,7 +214,7 @@ Partial Class Rpt_InconsistentCOAMap
         Me.cboToYear.assemblyName = Nothing
         Me.cboToYear.BackColor = System.Drawing.Color.Transparent
         Me.cboToYear.ConnectionString = Nothing
-        Me.cboToYear.DataType = DrateTix.FMerge_LookUp.intDataType.ConString
+        Me.cboToYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToYear.DecimalPoint = 0
         Me.cboToYear.IncludeField = Nothing
         Me.cboToYear.IncludeID = False
@@ -223,7 +223,7 @@ Partial Class Rpt_InconsistentCOAMap
         Me.cboToYear.MaxLength = Nothing
         Me.cboToYear.Name = "cboToYear"
         Me.cboToYear.OrderBy = Nothing
-        Me.cboToYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QueryString
+        Me.cboToYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToYear.ReturnValue = Nothing
         Me.cboToYear.RowsPerPage = 0
         Me.cboToYear.SetQuerry = Nothing
@@ -251,7 +251,7 @@ Partial Class Rpt_InconsistentCOAMap
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.ConString
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -260,7 +260,7 @@ Partial Class Rpt_InconsistentCOAMap
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QueryString
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -288,7 +288,7 @@ Partial Class Rpt_InconsistentCOAMap
         Me.cboToPeriod.assemblyName = Nothing
         Me.cboToPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboToPeriod.ConnectionString = Nothing
-        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.ConString
+        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToPeriod.DecimalPoint = 0
         Me.cboToPeriod.IncludeField = Nothing
         Me.cboToPeriod.IncludeID = False
@@ -297,7 +297,7 @@ Partial Class Rpt_InconsistentCOAMap
         Me.cboToPeriod.MaxLength = Nothing
         Me.cboToPeriod.Name = "cboToPeriod"
         Me.cboToPeriod.OrderBy = Nothing
-        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QueryString
+        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToPeriod.ReturnValue = Nothing
         Me.cboToPeriod.RowsPerPage = 0
         Me.cboToPeriod.SetQuerry = Nothing

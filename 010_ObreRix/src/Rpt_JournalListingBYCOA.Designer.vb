@@ -154,7 +154,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -163,7 +163,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.MasterType
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -180,7 +180,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -189,7 +189,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.MasterType
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -228,7 +228,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboView.assemblyName = Nothing
         Me.cboView.BackColor = System.Drawing.Color.Transparent
         Me.cboView.ConnectionString = Nothing
-        Me.cboView.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboView.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboView.DecimalPoint = 0
         Me.cboView.IncludeField = Nothing
         Me.cboView.IncludeID = False
@@ -237,7 +237,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboView.MaxLength = Nothing
         Me.cboView.Name = "cboView"
         Me.cboView.OrderBy = Nothing
-        Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.MasterType
+        Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboView.ReturnValue = Nothing
         Me.cboView.RowsPerPage = 0
         Me.cboView.SetQuerry = Nothing
@@ -265,7 +265,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboFromYear.assemblyName = Nothing
         Me.cboFromYear.BackColor = System.Drawing.Color.Transparent
         Me.cboFromYear.ConnectionString = Nothing
-        Me.cboFromYear.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboFromYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromYear.DecimalPoint = 0
         Me.cboFromYear.IncludeField = Nothing
         Me.cboFromYear.IncludeID = False
@@ -274,7 +274,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboFromYear.MaxLength = Nothing
         Me.cboFromYear.Name = "cboFromYear"
         Me.cboFromYear.OrderBy = Nothing
-        Me.cboFromYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.MasterType
+        Me.cboFromYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromYear.ReturnValue = Nothing
         Me.cboFromYear.RowsPerPage = 0
         Me.cboFromYear.SetQuerry = Nothing
@@ -302,7 +302,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboToYear.assemblyName = Nothing
         Me.cboToYear.BackColor = System.Drawing.Color.Transparent
         Me.cboToYear.ConnectionString = Nothing
-        Me.cboToYear.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboToYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToYear.DecimalPoint = 0
         Me.cboToYear.IncludeField = Nothing
         Me.cboToYear.IncludeID = False
@@ -311,7 +311,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboToYear.MaxLength = Nothing
         Me.cboToYear.Name = "cboToYear"
         Me.cboToYear.OrderBy = Nothing
-        Me.cboToYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.MasterType
+        Me.cboToYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToYear.ReturnValue = Nothing
         Me.cboToYear.RowsPerPage = 0
         Me.cboToYear.SetQuerry = Nothing
@@ -339,7 +339,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -348,7 +348,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.MasterType
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -376,7 +376,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboToPeriod.assemblyName = Nothing
         Me.cboToPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboToPeriod.ConnectionString = Nothing
-        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToPeriod.DecimalPoint = 0
         Me.cboToPeriod.IncludeField = Nothing
         Me.cboToPeriod.IncludeID = False
@@ -385,7 +385,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboToPeriod.MaxLength = Nothing
         Me.cboToPeriod.Name = "cboToPeriod"
         Me.cboToPeriod.OrderBy = Nothing
-        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.MasterType
+        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToPeriod.ReturnValue = Nothing
         Me.cboToPeriod.RowsPerPage = 0
         Me.cboToPeriod.SetQuerry = Nothing
@@ -449,7 +449,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboAgrEntity.assemblyName = Nothing
         Me.cboAgrEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboAgrEntity.ConnectionString = Nothing
-        Me.cboAgrEntity.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboAgrEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAgrEntity.DecimalPoint = 0
         Me.cboAgrEntity.IncludeField = Nothing
         Me.cboAgrEntity.IncludeID = False
@@ -458,7 +458,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboAgrEntity.MaxLength = Nothing
         Me.cboAgrEntity.Name = "cboAgrEntity"
         Me.cboAgrEntity.OrderBy = Nothing
-        Me.cboAgrEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.MasterType
+        Me.cboAgrEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAgrEntity.ReturnValue = Nothing
         Me.cboAgrEntity.RowsPerPage = 0
         Me.cboAgrEntity.SetQuerry = Nothing
@@ -475,7 +475,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboAgrGroup.assemblyName = Nothing
         Me.cboAgrGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboAgrGroup.ConnectionString = Nothing
-        Me.cboAgrGroup.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboAgrGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAgrGroup.DecimalPoint = 0
         Me.cboAgrGroup.IncludeField = Nothing
         Me.cboAgrGroup.IncludeID = False
@@ -484,7 +484,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboAgrGroup.MaxLength = Nothing
         Me.cboAgrGroup.Name = "cboAgrGroup"
         Me.cboAgrGroup.OrderBy = Nothing
-        Me.cboAgrGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.MasterType
+        Me.cboAgrGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAgrGroup.ReturnValue = Nothing
         Me.cboAgrGroup.RowsPerPage = 0
         Me.cboAgrGroup.SetQuerry = Nothing
@@ -523,7 +523,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboSortBy.assemblyName = Nothing
         Me.cboSortBy.BackColor = System.Drawing.Color.Transparent
         Me.cboSortBy.ConnectionString = Nothing
-        Me.cboSortBy.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboSortBy.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSortBy.DecimalPoint = 0
         Me.cboSortBy.IncludeField = Nothing
         Me.cboSortBy.IncludeID = False
@@ -532,7 +532,7 @@ Partial Class Rpt_JournalListingBYCOA
         Me.cboSortBy.MaxLength = Nothing
         Me.cboSortBy.Name = "cboSortBy"
         Me.cboSortBy.OrderBy = Nothing
-        Me.cboSortBy.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.MasterType
+        Me.cboSortBy.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSortBy.ReturnValue = Nothing
         Me.cboSortBy.RowsPerPage = 0
         Me.cboSortBy.SetQuerry = Nothing

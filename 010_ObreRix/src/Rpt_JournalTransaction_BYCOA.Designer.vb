@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_JournalTransaction_BYCOA
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -142,7 +142,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.ValueMember
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -151,7 +151,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ValueMember
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -168,7 +168,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.ValueMember
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -177,7 +177,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ValueMember
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -216,7 +216,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboDetails.assemblyName = Nothing
         Me.cboDetails.BackColor = System.Drawing.Color.Transparent
         Me.cboDetails.ConnectionString = Nothing
-        Me.cboDetails.DataType = DrateTix.FMerge_LookUp.intDataType.ValueMember
+        Me.cboDetails.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDetails.DecimalPoint = 0
         Me.cboDetails.IncludeField = Nothing
         Me.cboDetails.IncludeID = False
@@ -225,7 +225,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboDetails.MaxLength = Nothing
         Me.cboDetails.Name = "cboDetails"
         Me.cboDetails.OrderBy = Nothing
-        Me.cboDetails.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ValueMember
+        Me.cboDetails.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDetails.ReturnValue = Nothing
         Me.cboDetails.RowsPerPage = 0
         Me.cboDetails.SetQuerry = Nothing
@@ -268,7 +268,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboCOALevel4.assemblyName = Nothing
         Me.cboCOALevel4.BackColor = System.Drawing.Color.Transparent
         Me.cboCOALevel4.ConnectionString = Nothing
-        Me.cboCOALevel4.DataType = DrateTix.FMerge_LookUp.intDataType.ValueMember
+        Me.cboCOALevel4.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCOALevel4.DecimalPoint = 0
         Me.cboCOALevel4.IncludeField = Nothing
         Me.cboCOALevel4.IncludeID = False
@@ -277,7 +277,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboCOALevel4.MaxLength = Nothing
         Me.cboCOALevel4.Name = "cboCOALevel4"
         Me.cboCOALevel4.OrderBy = Nothing
-        Me.cboCOALevel4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ValueMember
+        Me.cboCOALevel4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCOALevel4.ReturnValue = Nothing
         Me.cboCOALevel4.RowsPerPage = 0
         Me.cboCOALevel4.SetQuerry = Nothing
@@ -305,7 +305,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboFromYear.assemblyName = Nothing
         Me.cboFromYear.BackColor = System.Drawing.Color.Transparent
         Me.cboFromYear.ConnectionString = Nothing
-        Me.cboFromYear.DataType = DrateTix.FMerge_LookUp.intDataType.ValueMember
+        Me.cboFromYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromYear.DecimalPoint = 0
         Me.cboFromYear.IncludeField = Nothing
         Me.cboFromYear.IncludeID = False
@@ -314,7 +314,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboFromYear.MaxLength = Nothing
         Me.cboFromYear.Name = "cboFromYear"
         Me.cboFromYear.OrderBy = Nothing
-        Me.cboFromYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ValueMember
+        Me.cboFromYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromYear.ReturnValue = Nothing
         Me.cboFromYear.RowsPerPage = 0
         Me.cboFromYear.SetQuerry = Nothing
@@ -342,7 +342,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboToYear.assemblyName = Nothing
         Me.cboToYear.BackColor = System.Drawing.Color.Transparent
         Me.cboToYear.ConnectionString = Nothing
-        Me.cboToYear.DataType = DrateTix.FMerge_LookUp.intDataType.ValueMember
+        Me.cboToYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToYear.DecimalPoint = 0
         Me.cboToYear.IncludeField = Nothing
         Me.cboToYear.IncludeID = False
@@ -351,7 +351,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboToYear.MaxLength = Nothing
         Me.cboToYear.Name = "cboToYear"
         Me.cboToYear.OrderBy = Nothing
-        Me.cboToYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ValueMember
+        Me.cboToYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToYear.ReturnValue = Nothing
         Me.cboToYear.RowsPerPage = 0
         Me.cboToYear.SetQuerry = Nothing
@@ -379,7 +379,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.ValueMember
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -388,7 +388,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ValueMember
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -416,7 +416,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboToPeriod.assemblyName = Nothing
         Me.cboToPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboToPeriod.ConnectionString = Nothing
-        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.ValueMember
+        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToPeriod.DecimalPoint = 0
         Me.cboToPeriod.IncludeField = Nothing
         Me.cboToPeriod.IncludeID = False
@@ -425,7 +425,7 @@ Partial Class Rpt_JournalTransaction_BYCOA
         Me.cboToPeriod.MaxLength = Nothing
         Me.cboToPeriod.Name = "cboToPeriod"
         Me.cboToPeriod.OrderBy = Nothing
-        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ValueMember
+        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToPeriod.ReturnValue = Nothing
         Me.cboToPeriod.RowsPerPage = 0
         Me.cboToPeriod.SetQuerry = Nothing

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_JrSegmentValidation
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -90,7 +90,7 @@ Partial Class Rpt_JrSegmentValidation
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.DataString
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(123, 98)
         Me.txtFileName.Name = "txtFileName"
         Me.txtFileName.Size = New System.Drawing.Size(315, 20)
@@ -119,7 +119,7 @@ Partial Class Rpt_JrSegmentValidation
         'txtExportLocation
         '
         Me.txtExportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.DataString
+        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExportLocation.Enabled = False
         Me.txtExportLocation.Location = New System.Drawing.Point(123, 73)
         Me.txtExportLocation.Name = "txtExportLocation"

@@ -93,7 +93,7 @@ Partial Class Rpt_Recon_Supporting_E
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.TEXT
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -119,7 +119,7 @@ Partial Class Rpt_Recon_Supporting_E
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.TEXT
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -167,7 +167,7 @@ Partial Class Rpt_Recon_Supporting_E
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.TEXT
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -176,7 +176,7 @@ Partial Class Rpt_Recon_Supporting_E
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Period
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -223,7 +223,7 @@ Partial Class Rpt_Recon_Supporting_E
         '
         Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
         Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
-        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.lftCenter
+        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.MiddleLeft
         Me.chkSaveUponClosing.Checked = False
         Me.chkSaveUponClosing.GradientMode = FMergeControl.LinearGradientMode.Horizontal
         Me.chkSaveUponClosing.LabelText = "[Check Box Description]"
@@ -241,7 +241,7 @@ Partial Class Rpt_Recon_Supporting_E
         Me.cboSubCategory.assemblyName = Nothing
         Me.cboSubCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboSubCategory.ConnectionString = Nothing
-        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.TEXT
+        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSubCategory.DecimalPoint = 0
         Me.cboSubCategory.IncludeField = Nothing
         Me.cboSubCategory.IncludeID = False
@@ -278,7 +278,7 @@ Partial Class Rpt_Recon_Supporting_E
         Me.cboMainCategory.assemblyName = Nothing
         Me.cboMainCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboMainCategory.ConnectionString = Nothing
-        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.TEXT
+        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMainCategory.DecimalPoint = 0
         Me.cboMainCategory.IncludeField = Nothing
         Me.cboMainCategory.IncludeID = False
@@ -319,7 +319,7 @@ Partial Class Rpt_Recon_Supporting_E
         'txtExportLocation
         '
         Me.txtExportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.TEXT
+        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExportLocation.Enabled = False
         Me.txtExportLocation.Location = New System.Drawing.Point(133, 210)
         Me.txtExportLocation.Name = "txtExportLocation"

@@ -7,7 +7,7 @@ Imports ObreRix.globalModule
 ''' supporting schedule.
 ''' </summary>
 Public Class Rpt_Recon_Supporting_E
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     Dim pclsNonCash As New clsCFErrorTrack_NonCash
     Dim pclsCashFlowStatement As New clsCashFlowStatement

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_Reports_Associate_AcqDisp_TB
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -99,7 +99,7 @@ Partial Class Rpt_Reports_Associate_AcqDisp_TB
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.VARCHAR
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -108,7 +108,7 @@ Partial Class Rpt_Reports_Associate_AcqDisp_TB
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Adhoc
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -136,7 +136,7 @@ Partial Class Rpt_Reports_Associate_AcqDisp_TB
         Me.cboSelection.assemblyName = Nothing
         Me.cboSelection.BackColor = System.Drawing.Color.Transparent
         Me.cboSelection.ConnectionString = Nothing
-        Me.cboSelection.DataType = DrateTix.FMerge_LookUp.intDataType.VARCHAR
+        Me.cboSelection.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSelection.DecimalPoint = 0
         Me.cboSelection.IncludeField = Nothing
         Me.cboSelection.IncludeID = False
@@ -145,7 +145,7 @@ Partial Class Rpt_Reports_Associate_AcqDisp_TB
         Me.cboSelection.MaxLength = Nothing
         Me.cboSelection.Name = "cboSelection"
         Me.cboSelection.OrderBy = Nothing
-        Me.cboSelection.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Adhoc
+        Me.cboSelection.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSelection.ReturnValue = Nothing
         Me.cboSelection.RowsPerPage = 0
         Me.cboSelection.SetQuerry = Nothing

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_Reports_AuditTrial
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -80,7 +80,7 @@ Partial Class Rpt_Reports_AuditTrial
         Me.cboUser.assemblyName = Nothing
         Me.cboUser.BackColor = System.Drawing.Color.Transparent
         Me.cboUser.ConnectionString = Nothing
-        Me.cboUser.DataType = DrateTix.FMerge_LookUp.intDataType.CharString_Type
+        Me.cboUser.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboUser.DecimalPoint = 0
         Me.cboUser.IncludeField = Nothing
         Me.cboUser.IncludeID = False
@@ -89,7 +89,7 @@ Partial Class Rpt_Reports_AuditTrial
         Me.cboUser.MaxLength = Nothing
         Me.cboUser.Name = "cboUser"
         Me.cboUser.OrderBy = Nothing
-        Me.cboUser.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Field
+        Me.cboUser.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboUser.ReturnValue = Nothing
         Me.cboUser.RowsPerPage = 0
         Me.cboUser.SetQuerry = Nothing
@@ -117,7 +117,7 @@ Partial Class Rpt_Reports_AuditTrial
         Me.cboFormDesc.assemblyName = Nothing
         Me.cboFormDesc.BackColor = System.Drawing.Color.Transparent
         Me.cboFormDesc.ConnectionString = Nothing
-        Me.cboFormDesc.DataType = DrateTix.FMerge_LookUp.intDataType.CharString_Type
+        Me.cboFormDesc.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFormDesc.DecimalPoint = 0
         Me.cboFormDesc.IncludeField = Nothing
         Me.cboFormDesc.IncludeID = False
@@ -126,7 +126,7 @@ Partial Class Rpt_Reports_AuditTrial
         Me.cboFormDesc.MaxLength = Nothing
         Me.cboFormDesc.Name = "cboFormDesc"
         Me.cboFormDesc.OrderBy = Nothing
-        Me.cboFormDesc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Querry
+        Me.cboFormDesc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFormDesc.ReturnValue = Nothing
         Me.cboFormDesc.RowsPerPage = 0
         Me.cboFormDesc.SetQuerry = Nothing
@@ -173,7 +173,7 @@ Partial Class Rpt_Reports_AuditTrial
         '
         Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
         Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
-        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.RightTextLeft
+        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.MiddleRight
         Me.chkSaveUponClosing.Checked = False
         Me.chkSaveUponClosing.GradientMode = FMergeControl.LinearGradientMode.Horizontal
         Me.chkSaveUponClosing.LabelText = "[Check Box Description]"

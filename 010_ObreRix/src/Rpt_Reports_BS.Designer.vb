@@ -217,7 +217,7 @@ Partial Class Rpt_Reports_BS
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.varChar
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -226,7 +226,7 @@ Partial Class Rpt_Reports_BS
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.rawQuerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -243,7 +243,7 @@ Partial Class Rpt_Reports_BS
         Me.cboLevel.assemblyName = Nothing
         Me.cboLevel.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel.ConnectionString = Nothing
-        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.varChar
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel.DecimalPoint = 0
         Me.cboLevel.IncludeField = Nothing
         Me.cboLevel.IncludeID = False
@@ -252,7 +252,7 @@ Partial Class Rpt_Reports_BS
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.rawQuerry
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing
@@ -280,7 +280,7 @@ Partial Class Rpt_Reports_BS
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.varChar
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -289,7 +289,7 @@ Partial Class Rpt_Reports_BS
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.rawQuerry
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -379,7 +379,7 @@ Partial Class Rpt_Reports_BS
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.varChar
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -388,7 +388,7 @@ Partial Class Rpt_Reports_BS
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Free
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -416,7 +416,7 @@ Partial Class Rpt_Reports_BS
         Me.cboDetails.assemblyName = Nothing
         Me.cboDetails.BackColor = System.Drawing.Color.Transparent
         Me.cboDetails.ConnectionString = Nothing
-        Me.cboDetails.DataType = DrateTix.FMerge_LookUp.intDataType.varChar
+        Me.cboDetails.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDetails.DecimalPoint = 0
         Me.cboDetails.IncludeField = Nothing
         Me.cboDetails.IncludeID = False
@@ -425,7 +425,7 @@ Partial Class Rpt_Reports_BS
         Me.cboDetails.MaxLength = Nothing
         Me.cboDetails.Name = "cboDetails"
         Me.cboDetails.OrderBy = Nothing
-        Me.cboDetails.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.rawQuerry
+        Me.cboDetails.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDetails.ReturnValue = Nothing
         Me.cboDetails.RowsPerPage = 0
         Me.cboDetails.SetQuerry = Nothing

@@ -331,7 +331,7 @@ Public Class Rpt_Reports_BS
         Dim lrdButton As RadioButton = CType(sender, RadioButton)
 
         ' This reset runs on both checking and unchecking, before the Checked test.
-        cboFromPeriod.QuerryType = FMerge_LookUp.intQuerryType.Free
+        cboFromPeriod.QuerryType = FMerge_LookUp.intQuerryType.Normal
         If lrdButton.Checked = True Then
             gf_retrieveLookUpPeriod(cboFromPeriod)
             ' Year to date and multiple period use the transaction year type as the period label.

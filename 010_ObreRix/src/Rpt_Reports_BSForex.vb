@@ -192,7 +192,7 @@ Public Class Rpt_Reports_BSForex
     Private Sub rdCheck_Others(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rdYearToDate.CheckedChanged
         With CType(sender, RadioButton)
             ' This runs on uncheck too, before the Checked test.
-            cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Period
+            cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
             If .Checked Then
                 Call clsExtended.gf_retrieveLookUpPeriod(Me.cboFromPeriod, "")
                 lblFromPeriod.Text = clsData.TransactionYearType

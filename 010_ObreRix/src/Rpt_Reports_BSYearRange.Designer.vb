@@ -157,7 +157,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.LookUp
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -166,7 +166,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -183,7 +183,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboLevel.assemblyName = Nothing
         Me.cboLevel.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel.ConnectionString = Nothing
-        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.LookUp
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel.DecimalPoint = 0
         Me.cboLevel.IncludeField = Nothing
         Me.cboLevel.IncludeID = False
@@ -192,7 +192,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing
@@ -220,7 +220,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.LookUp
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -229,7 +229,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -308,7 +308,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboDetails.assemblyName = Nothing
         Me.cboDetails.BackColor = System.Drawing.Color.Transparent
         Me.cboDetails.ConnectionString = Nothing
-        Me.cboDetails.DataType = DrateTix.FMerge_LookUp.intDataType.LookUp
+        Me.cboDetails.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDetails.DecimalPoint = 0
         Me.cboDetails.IncludeField = Nothing
         Me.cboDetails.IncludeID = False
@@ -317,7 +317,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboDetails.MaxLength = Nothing
         Me.cboDetails.Name = "cboDetails"
         Me.cboDetails.OrderBy = Nothing
-        Me.cboDetails.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboDetails.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDetails.ReturnValue = Nothing
         Me.cboDetails.RowsPerPage = 0
         Me.cboDetails.SetQuerry = Nothing
@@ -385,7 +385,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboFromYear.assemblyName = Nothing
         Me.cboFromYear.BackColor = System.Drawing.Color.Transparent
         Me.cboFromYear.ConnectionString = Nothing
-        Me.cboFromYear.DataType = DrateTix.FMerge_LookUp.intDataType.LookUp
+        Me.cboFromYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromYear.DecimalPoint = 0
         Me.cboFromYear.IncludeField = Nothing
         Me.cboFromYear.IncludeID = False
@@ -394,7 +394,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboFromYear.MaxLength = Nothing
         Me.cboFromYear.Name = "cboFromYear"
         Me.cboFromYear.OrderBy = Nothing
-        Me.cboFromYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboFromYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromYear.ReturnValue = Nothing
         Me.cboFromYear.RowsPerPage = 0
         Me.cboFromYear.SetQuerry = Nothing
@@ -422,7 +422,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboToYear.assemblyName = Nothing
         Me.cboToYear.BackColor = System.Drawing.Color.Transparent
         Me.cboToYear.ConnectionString = Nothing
-        Me.cboToYear.DataType = DrateTix.FMerge_LookUp.intDataType.LookUp
+        Me.cboToYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToYear.DecimalPoint = 0
         Me.cboToYear.IncludeField = Nothing
         Me.cboToYear.IncludeID = False
@@ -431,7 +431,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboToYear.MaxLength = Nothing
         Me.cboToYear.Name = "cboToYear"
         Me.cboToYear.OrderBy = Nothing
-        Me.cboToYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboToYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToYear.ReturnValue = Nothing
         Me.cboToYear.RowsPerPage = 0
         Me.cboToYear.SetQuerry = Nothing
@@ -459,7 +459,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboReportingPeriod.assemblyName = Nothing
         Me.cboReportingPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboReportingPeriod.ConnectionString = Nothing
-        Me.cboReportingPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.LookUp
+        Me.cboReportingPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReportingPeriod.DecimalPoint = 0
         Me.cboReportingPeriod.IncludeField = Nothing
         Me.cboReportingPeriod.IncludeID = False
@@ -468,7 +468,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboReportingPeriod.MaxLength = Nothing
         Me.cboReportingPeriod.Name = "cboReportingPeriod"
         Me.cboReportingPeriod.OrderBy = Nothing
-        Me.cboReportingPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboReportingPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReportingPeriod.ReturnValue = Nothing
         Me.cboReportingPeriod.RowsPerPage = 0
         Me.cboReportingPeriod.SetQuerry = Nothing
@@ -496,7 +496,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboReportingPeriodLatestYr.assemblyName = Nothing
         Me.cboReportingPeriodLatestYr.BackColor = System.Drawing.Color.Transparent
         Me.cboReportingPeriodLatestYr.ConnectionString = Nothing
-        Me.cboReportingPeriodLatestYr.DataType = DrateTix.FMerge_LookUp.intDataType.LookUp
+        Me.cboReportingPeriodLatestYr.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReportingPeriodLatestYr.DecimalPoint = 0
         Me.cboReportingPeriodLatestYr.IncludeField = Nothing
         Me.cboReportingPeriodLatestYr.IncludeID = False
@@ -505,7 +505,7 @@ Partial Class Rpt_Reports_BSYearRange
         Me.cboReportingPeriodLatestYr.MaxLength = Nothing
         Me.cboReportingPeriodLatestYr.Name = "cboReportingPeriodLatestYr"
         Me.cboReportingPeriodLatestYr.OrderBy = Nothing
-        Me.cboReportingPeriodLatestYr.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboReportingPeriodLatestYr.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReportingPeriodLatestYr.ReturnValue = Nothing
         Me.cboReportingPeriodLatestYr.RowsPerPage = 0
         Me.cboReportingPeriodLatestYr.SetQuerry = Nothing

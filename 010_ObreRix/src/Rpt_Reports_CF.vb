@@ -6,7 +6,7 @@ Imports FMergeBusiness
 ''' exclusive.
 ''' </summary>
 Public Class Rpt_Reports_CF
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
 #Region "Global classes and fields"
     Dim pclsCashFlow As New clsCashFlow
@@ -285,7 +285,7 @@ Public Class Rpt_Reports_CF
         Dim rbYearToDate As RadioButton = DirectCast(sender, RadioButton)
         ' The period lookup is set back to form-supplied querying each time either of these radios
         ' changes.
-        cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.GetType_From_Form
+        cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         If rbYearToDate.Checked = True Then
             ' An empty period type is passed, and the label takes the configured transaction year
             ' type instead.

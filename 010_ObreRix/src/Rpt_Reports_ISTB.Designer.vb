@@ -112,7 +112,7 @@ Partial Class Rpt_Reports_ISTB
         Me.cboLevel.assemblyName = Nothing
         Me.cboLevel.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel.ConnectionString = Nothing
-        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.ftString
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel.DecimalPoint = 0
         Me.cboLevel.IncludeField = Nothing
         Me.cboLevel.IncludeID = False
@@ -121,7 +121,7 @@ Partial Class Rpt_Reports_ISTB
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookUpTable
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing
@@ -188,7 +188,7 @@ Partial Class Rpt_Reports_ISTB
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.ftString
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -197,7 +197,7 @@ Partial Class Rpt_Reports_ISTB
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookUpQuerry
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -237,7 +237,7 @@ Partial Class Rpt_Reports_ISTB
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.ftString
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -246,7 +246,7 @@ Partial Class Rpt_Reports_ISTB
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookUpTable
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing

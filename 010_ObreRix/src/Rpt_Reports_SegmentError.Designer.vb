@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_Reports_SegmentError
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -183,7 +183,7 @@ Partial Class Rpt_Reports_SegmentError
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.strQuerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -209,7 +209,7 @@ Partial Class Rpt_Reports_SegmentError
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.strQuerry
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -257,7 +257,7 @@ Partial Class Rpt_Reports_SegmentError
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.strRtnValue
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -370,7 +370,7 @@ Partial Class Rpt_Reports_SegmentError
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.strQuerry
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing
@@ -394,7 +394,7 @@ Partial Class Rpt_Reports_SegmentError
         '
         Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
         Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
-        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.LeftSide
+        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.MiddleLeft
         Me.chkSaveUponClosing.Checked = False
         Me.chkSaveUponClosing.GradientMode = FMergeControl.LinearGradientMode.Horizontal
         Me.chkSaveUponClosing.LabelText = "[Check Box Description]"

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_Reports_SysDataError
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -81,7 +81,7 @@ Partial Class Rpt_Reports_SysDataError
         Me.cboSystemDataType.assemblyName = Nothing
         Me.cboSystemDataType.BackColor = System.Drawing.Color.Transparent
         Me.cboSystemDataType.ConnectionString = Nothing
-        Me.cboSystemDataType.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboSystemDataType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSystemDataType.DecimalPoint = 0
         Me.cboSystemDataType.IncludeField = Nothing
         Me.cboSystemDataType.IncludeID = False
@@ -137,7 +137,7 @@ Partial Class Rpt_Reports_SysDataError
         '
         Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
         Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
-        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.RightCenter
+        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.MiddleRight
         Me.chkSaveUponClosing.Checked = False
         Me.chkSaveUponClosing.GradientMode = FMergeControl.LinearGradientMode.BackwardDiagonal
         Me.chkSaveUponClosing.LabelText = "[Check Box Description]"
@@ -149,7 +149,7 @@ Partial Class Rpt_Reports_SysDataError
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(124, 131)
         Me.txtFileName.Name = "txtFileName"
         Me.txtFileName.Size = New System.Drawing.Size(315, 20)
@@ -178,7 +178,7 @@ Partial Class Rpt_Reports_SysDataError
         'txtExportLocation
         '
         Me.txtExportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExportLocation.Enabled = False
         Me.txtExportLocation.Location = New System.Drawing.Point(124, 106)
         Me.txtExportLocation.Name = "txtExportLocation"

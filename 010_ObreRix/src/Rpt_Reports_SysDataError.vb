@@ -1,5 +1,5 @@
 Public Class Rpt_Reports_SysDataError
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     Dim pclsRptSysDataError As New FMergeBusiness.clsRptSysDataError
 

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_Reports_TBRawDataCompare
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -123,7 +123,7 @@ Partial Class Rpt_Reports_TBRawDataCompare
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -132,7 +132,7 @@ Partial Class Rpt_Reports_TBRawDataCompare
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoreProc
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -160,7 +160,7 @@ Partial Class Rpt_Reports_TBRawDataCompare
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -169,7 +169,7 @@ Partial Class Rpt_Reports_TBRawDataCompare
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Manual
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -186,7 +186,7 @@ Partial Class Rpt_Reports_TBRawDataCompare
         Me.cboBased.assemblyName = Nothing
         Me.cboBased.BackColor = System.Drawing.Color.Transparent
         Me.cboBased.ConnectionString = Nothing
-        Me.cboBased.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboBased.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBased.DecimalPoint = 0
         Me.cboBased.IncludeField = Nothing
         Me.cboBased.IncludeID = False
@@ -195,7 +195,7 @@ Partial Class Rpt_Reports_TBRawDataCompare
         Me.cboBased.MaxLength = Nothing
         Me.cboBased.Name = "cboBased"
         Me.cboBased.OrderBy = Nothing
-        Me.cboBased.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Manual
+        Me.cboBased.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBased.ReturnValue = Nothing
         Me.cboBased.RowsPerPage = 0
         Me.cboBased.SetQuerry = Nothing
@@ -239,7 +239,7 @@ Partial Class Rpt_Reports_TBRawDataCompare
         Me.cboCompareVerOne.assemblyName = Nothing
         Me.cboCompareVerOne.BackColor = System.Drawing.Color.Transparent
         Me.cboCompareVerOne.ConnectionString = Nothing
-        Me.cboCompareVerOne.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboCompareVerOne.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCompareVerOne.DecimalPoint = 0
         Me.cboCompareVerOne.IncludeField = Nothing
         Me.cboCompareVerOne.IncludeID = False
@@ -248,7 +248,7 @@ Partial Class Rpt_Reports_TBRawDataCompare
         Me.cboCompareVerOne.MaxLength = Nothing
         Me.cboCompareVerOne.Name = "cboCompareVerOne"
         Me.cboCompareVerOne.OrderBy = Nothing
-        Me.cboCompareVerOne.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Manual
+        Me.cboCompareVerOne.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCompareVerOne.ReturnValue = Nothing
         Me.cboCompareVerOne.RowsPerPage = 0
         Me.cboCompareVerOne.SetQuerry = Nothing
@@ -276,7 +276,7 @@ Partial Class Rpt_Reports_TBRawDataCompare
         Me.cboCompareVerTwo.assemblyName = Nothing
         Me.cboCompareVerTwo.BackColor = System.Drawing.Color.Transparent
         Me.cboCompareVerTwo.ConnectionString = Nothing
-        Me.cboCompareVerTwo.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboCompareVerTwo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCompareVerTwo.DecimalPoint = 0
         Me.cboCompareVerTwo.IncludeField = Nothing
         Me.cboCompareVerTwo.IncludeID = False
@@ -285,7 +285,7 @@ Partial Class Rpt_Reports_TBRawDataCompare
         Me.cboCompareVerTwo.MaxLength = Nothing
         Me.cboCompareVerTwo.Name = "cboCompareVerTwo"
         Me.cboCompareVerTwo.OrderBy = Nothing
-        Me.cboCompareVerTwo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Manual
+        Me.cboCompareVerTwo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCompareVerTwo.ReturnValue = Nothing
         Me.cboCompareVerTwo.RowsPerPage = 0
         Me.cboCompareVerTwo.SetQuerry = Nothing
@@ -313,7 +313,7 @@ Partial Class Rpt_Reports_TBRawDataCompare
         Me.cboView.assemblyName = Nothing
         Me.cboView.BackColor = System.Drawing.Color.Transparent
         Me.cboView.ConnectionString = Nothing
-        Me.cboView.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterType
+        Me.cboView.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboView.DecimalPoint = 0
         Me.cboView.IncludeField = Nothing
         Me.cboView.IncludeID = False
@@ -322,7 +322,7 @@ Partial Class Rpt_Reports_TBRawDataCompare
         Me.cboView.MaxLength = Nothing
         Me.cboView.Name = "cboView"
         Me.cboView.OrderBy = Nothing
-        Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Manual
+        Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboView.ReturnValue = Nothing
         Me.cboView.RowsPerPage = 0
         Me.cboView.SetQuerry = Nothing

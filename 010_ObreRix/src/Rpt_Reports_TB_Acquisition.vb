@@ -3,7 +3,7 @@ Imports FMergeBusiness.clsData
 Imports DrateTix
 Imports FMergeBusiness
 Public Class Rpt_Reports_TB_Acquisition
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     Private pclsTrialBalanceAcq As New clsWProcessOBTB
     Private pclsTrialBalance As New clsTrialBalance

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_Secondary_Segment
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -128,7 +128,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboLevel.assemblyName = Nothing
         Me.cboLevel.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel.ConnectionString = Nothing
-        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel.DecimalPoint = 0
         Me.cboLevel.IncludeField = Nothing
         Me.cboLevel.IncludeID = False
@@ -137,7 +137,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing
@@ -165,7 +165,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -174,7 +174,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -241,7 +241,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -250,7 +250,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Form
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -301,7 +301,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -310,7 +310,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -412,7 +412,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboSegmentTypeA.assemblyName = Nothing
         Me.cboSegmentTypeA.BackColor = System.Drawing.Color.Transparent
         Me.cboSegmentTypeA.ConnectionString = Nothing
-        Me.cboSegmentTypeA.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboSegmentTypeA.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSegmentTypeA.DecimalPoint = 0
         Me.cboSegmentTypeA.IncludeField = Nothing
         Me.cboSegmentTypeA.IncludeID = False
@@ -421,7 +421,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboSegmentTypeA.MaxLength = Nothing
         Me.cboSegmentTypeA.Name = "cboSegmentTypeA"
         Me.cboSegmentTypeA.OrderBy = Nothing
-        Me.cboSegmentTypeA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboSegmentTypeA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSegmentTypeA.ReturnValue = Nothing
         Me.cboSegmentTypeA.RowsPerPage = 0
         Me.cboSegmentTypeA.SetQuerry = Nothing
@@ -449,7 +449,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboFilterOptionA.assemblyName = Nothing
         Me.cboFilterOptionA.BackColor = System.Drawing.Color.Transparent
         Me.cboFilterOptionA.ConnectionString = Nothing
-        Me.cboFilterOptionA.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboFilterOptionA.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFilterOptionA.DecimalPoint = 0
         Me.cboFilterOptionA.IncludeField = Nothing
         Me.cboFilterOptionA.IncludeID = False
@@ -458,7 +458,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboFilterOptionA.MaxLength = Nothing
         Me.cboFilterOptionA.Name = "cboFilterOptionA"
         Me.cboFilterOptionA.OrderBy = Nothing
-        Me.cboFilterOptionA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboFilterOptionA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFilterOptionA.ReturnValue = Nothing
         Me.cboFilterOptionA.RowsPerPage = 0
         Me.cboFilterOptionA.SetQuerry = Nothing
@@ -486,7 +486,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboFilterOptionB.assemblyName = Nothing
         Me.cboFilterOptionB.BackColor = System.Drawing.Color.Transparent
         Me.cboFilterOptionB.ConnectionString = Nothing
-        Me.cboFilterOptionB.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboFilterOptionB.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFilterOptionB.DecimalPoint = 0
         Me.cboFilterOptionB.IncludeField = Nothing
         Me.cboFilterOptionB.IncludeID = False
@@ -495,7 +495,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboFilterOptionB.MaxLength = Nothing
         Me.cboFilterOptionB.Name = "cboFilterOptionB"
         Me.cboFilterOptionB.OrderBy = Nothing
-        Me.cboFilterOptionB.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboFilterOptionB.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFilterOptionB.ReturnValue = Nothing
         Me.cboFilterOptionB.RowsPerPage = 0
         Me.cboFilterOptionB.SetQuerry = Nothing
@@ -523,7 +523,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboSegmentTypeB.assemblyName = Nothing
         Me.cboSegmentTypeB.BackColor = System.Drawing.Color.Transparent
         Me.cboSegmentTypeB.ConnectionString = Nothing
-        Me.cboSegmentTypeB.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboSegmentTypeB.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSegmentTypeB.DecimalPoint = 0
         Me.cboSegmentTypeB.IncludeField = Nothing
         Me.cboSegmentTypeB.IncludeID = False
@@ -532,7 +532,7 @@ Partial Class Rpt_Secondary_Segment
         Me.cboSegmentTypeB.MaxLength = Nothing
         Me.cboSegmentTypeB.Name = "cboSegmentTypeB"
         Me.cboSegmentTypeB.OrderBy = Nothing
-        Me.cboSegmentTypeB.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboSegmentTypeB.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSegmentTypeB.ReturnValue = Nothing
         Me.cboSegmentTypeB.RowsPerPage = 0
         Me.cboSegmentTypeB.SetQuerry = Nothing

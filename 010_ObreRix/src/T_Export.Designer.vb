@@ -95,7 +95,7 @@ Partial Class T_Export
         'txtExportLocation
         '
         Me.txtExportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.Type_String
+        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExportLocation.Enabled = False
         Me.txtExportLocation.Location = New System.Drawing.Point(108, 80)
         Me.txtExportLocation.Name = "txtExportLocation"

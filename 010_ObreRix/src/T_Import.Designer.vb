@@ -102,7 +102,7 @@ Partial Class T_Import
         'txtImportPassword
         '
         Me.txtImportPassword.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportPassword.DataType = DrateTix.FMerge_TextBox.intDataType.DataTypeAlphaNumeric
+        Me.txtImportPassword.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportPassword.Enabled = False
         Me.txtImportPassword.Location = New System.Drawing.Point(155, 99)
         Me.txtImportPassword.MaxLength = 23
@@ -147,7 +147,7 @@ Partial Class T_Import
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.DataTypeAlphaNumeric
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Enabled = False
         Me.txtImportLocation.Location = New System.Drawing.Point(155, 70)
         Me.txtImportLocation.Name = "txtImportLocation"

@@ -7,7 +7,7 @@ Imports FMergeBusiness.clsError
 ''' </summary>
 Public Class T_SLPMReg
 
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     Private pclsSLPM As New FMergeBusiness.clsSLPM
     Private blnValidateKey As Boolean = False

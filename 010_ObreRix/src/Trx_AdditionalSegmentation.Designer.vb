@@ -194,7 +194,7 @@ Partial Class Trx_AdditionalSegmentation
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(681, 431)
@@ -204,7 +204,7 @@ Partial Class Trx_AdditionalSegmentation
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(823, 431)
@@ -220,7 +220,7 @@ Partial Class Trx_AdditionalSegmentation
         Me.cboInvestingCo.assemblyName = "ObreRix"
         Me.cboInvestingCo.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestingCo.ConnectionString = Nothing
-        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.StringType
+        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestingCo.DecimalPoint = 0
         Me.cboInvestingCo.IncludeField = Nothing
         Me.cboInvestingCo.IncludeID = False
@@ -229,7 +229,7 @@ Partial Class Trx_AdditionalSegmentation
         Me.cboInvestingCo.MaxLength = Nothing
         Me.cboInvestingCo.Name = "cboInvestingCo"
         Me.cboInvestingCo.OrderBy = Nothing
-        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Lookup
+        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCo.ReturnValue = Nothing
         Me.cboInvestingCo.RowsPerPage = 0
         Me.cboInvestingCo.SetQuerry = Nothing
@@ -256,7 +256,7 @@ Partial Class Trx_AdditionalSegmentation
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.StringType
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -265,7 +265,7 @@ Partial Class Trx_AdditionalSegmentation
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Lookup
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -286,7 +286,7 @@ Partial Class Trx_AdditionalSegmentation
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemarks.Location = New System.Drawing.Point(75, 429)
         Me.txtRemarks.Multiline = True
@@ -330,7 +330,7 @@ Partial Class Trx_AdditionalSegmentation
         Me.cboPeriod.assemblyName = Nothing
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.StringType
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -339,7 +339,7 @@ Partial Class Trx_AdditionalSegmentation
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Lookup
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -351,7 +351,7 @@ Partial Class Trx_AdditionalSegmentation
         '
         'txtDiff
         '
-        Me.txtDiff.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtDiff.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDiff.Enabled = False
         Me.txtDiff.Location = New System.Drawing.Point(681, 458)
         Me.txtDiff.Name = "txtDiff"
@@ -375,7 +375,7 @@ Partial Class Trx_AdditionalSegmentation
         Me.cboDetailPeriod.assemblyName = "ObreRix"
         Me.cboDetailPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboDetailPeriod.ConnectionString = Nothing
-        Me.cboDetailPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.StringType
+        Me.cboDetailPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDetailPeriod.DecimalPoint = 0
         Me.cboDetailPeriod.IncludeField = Nothing
         Me.cboDetailPeriod.IncludeID = False
@@ -384,7 +384,7 @@ Partial Class Trx_AdditionalSegmentation
         Me.cboDetailPeriod.MaxLength = Nothing
         Me.cboDetailPeriod.Name = "cboDetailPeriod"
         Me.cboDetailPeriod.OrderBy = Nothing
-        Me.cboDetailPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Datatable
+        Me.cboDetailPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDetailPeriod.ReturnValue = Nothing
         Me.cboDetailPeriod.RowsPerPage = 0
         Me.cboDetailPeriod.SetQuerry = Nothing
@@ -411,7 +411,7 @@ Partial Class Trx_AdditionalSegmentation
         Me.cboHeader.assemblyName = "ObreRix"
         Me.cboHeader.BackColor = System.Drawing.Color.Transparent
         Me.cboHeader.ConnectionString = Nothing
-        Me.cboHeader.DataType = DrateTix.FMerge_LookUp.intDataType.StringType
+        Me.cboHeader.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboHeader.DecimalPoint = 0
         Me.cboHeader.IncludeField = Nothing
         Me.cboHeader.IncludeID = False
@@ -420,7 +420,7 @@ Partial Class Trx_AdditionalSegmentation
         Me.cboHeader.MaxLength = Nothing
         Me.cboHeader.Name = "cboHeader"
         Me.cboHeader.OrderBy = Nothing
-        Me.cboHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Lookup
+        Me.cboHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboHeader.ReturnValue = Nothing
         Me.cboHeader.RowsPerPage = 0
         Me.cboHeader.SetQuerry = Nothing

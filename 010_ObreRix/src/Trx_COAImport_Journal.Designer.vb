@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_COAImport_Journal
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -70,7 +70,7 @@ Partial Class Trx_COAImport_Journal
         Me.cboPeriod.assemblyName = Nothing
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.F_varchar
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -78,7 +78,7 @@ Partial Class Trx_COAImport_Journal
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Form
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -94,7 +94,7 @@ Partial Class Trx_COAImport_Journal
         Me.cboFiscalYear.assemblyName = Nothing
         Me.cboFiscalYear.BackColor = System.Drawing.Color.Transparent
         Me.cboFiscalYear.ConnectionString = Nothing
-        Me.cboFiscalYear.DataType = DrateTix.FMerge_LookUp.intDataType.F_varchar
+        Me.cboFiscalYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFiscalYear.DecimalPoint = 0
         Me.cboFiscalYear.IncludeField = Nothing
         Me.cboFiscalYear.IncludeID = False
@@ -102,7 +102,7 @@ Partial Class Trx_COAImport_Journal
         Me.cboFiscalYear.MaxLength = Nothing
         Me.cboFiscalYear.Name = "cboFiscalYear"
         Me.cboFiscalYear.OrderBy = Nothing
-        Me.cboFiscalYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Form
+        Me.cboFiscalYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFiscalYear.ReturnValue = Nothing
         Me.cboFiscalYear.RowsPerPage = 0
         Me.cboFiscalYear.SetQuerry = Nothing

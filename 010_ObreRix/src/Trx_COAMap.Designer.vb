@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_COAMap
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -340,8 +340,8 @@ Partial Class Trx_COAMap
         '
         'txtCurRate
         '
-        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.IsMinus
-        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.IsNumber
+        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCurRate.DecimalPoint = CType(7, Byte)
         Me.txtCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCurRate.Location = New System.Drawing.Point(331, 64)
@@ -354,8 +354,8 @@ Partial Class Trx_COAMap
         '
         'txtPLCurRate
         '
-        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.IsMinus
-        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.IsNumber
+        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPLCurRate.DecimalPoint = CType(7, Byte)
         Me.txtPLCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPLCurRate.Location = New System.Drawing.Point(760, 66)

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_COAMap_Additional
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -146,7 +146,7 @@ Partial Class Trx_COAMap_Additional
         Me.cboLevel4AccountCode.assemblyName = Nothing
         Me.cboLevel4AccountCode.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel4AccountCode.ConnectionString = Nothing
-        Me.cboLevel4AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.vbString
+        Me.cboLevel4AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel4AccountCode.DecimalPoint = 0
         Me.cboLevel4AccountCode.IncludeField = Nothing
         Me.cboLevel4AccountCode.IncludeID = False
@@ -155,7 +155,7 @@ Partial Class Trx_COAMap_Additional
         Me.cboLevel4AccountCode.MaxLength = Nothing
         Me.cboLevel4AccountCode.Name = "cboLevel4AccountCode"
         Me.cboLevel4AccountCode.OrderBy = Nothing
-        Me.cboLevel4AccountCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Store
+        Me.cboLevel4AccountCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboLevel4AccountCode.ReturnValue = Nothing
         Me.cboLevel4AccountCode.RowsPerPage = 0
         Me.cboLevel4AccountCode.SetQuerry = Nothing
@@ -167,7 +167,7 @@ Partial Class Trx_COAMap_Additional
         'txtAccountCode
         '
         Me.txtAccountCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.vbString
+        Me.txtAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAccountCode.Location = New System.Drawing.Point(208, 127)
         Me.txtAccountCode.MaxLength = 20
         Me.txtAccountCode.Name = "txtAccountCode"
@@ -178,7 +178,7 @@ Partial Class Trx_COAMap_Additional
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.vbString
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(208, 162)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -278,7 +278,7 @@ Partial Class Trx_COAMap_Additional
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.vbString
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -287,7 +287,7 @@ Partial Class Trx_COAMap_Additional
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Store
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -508,7 +508,7 @@ Partial Class Trx_COAMap_Additional
         Me.cboFilterEntity.assemblyName = Nothing
         Me.cboFilterEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboFilterEntity.ConnectionString = Nothing
-        Me.cboFilterEntity.DataType = DrateTix.FMerge_LookUp.intDataType.vbString
+        Me.cboFilterEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFilterEntity.DecimalPoint = 0
         Me.cboFilterEntity.IncludeField = Nothing
         Me.cboFilterEntity.IncludeID = False
@@ -517,7 +517,7 @@ Partial Class Trx_COAMap_Additional
         Me.cboFilterEntity.MaxLength = Nothing
         Me.cboFilterEntity.Name = "cboFilterEntity"
         Me.cboFilterEntity.OrderBy = Nothing
-        Me.cboFilterEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Store
+        Me.cboFilterEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboFilterEntity.ReturnValue = Nothing
         Me.cboFilterEntity.RowsPerPage = 0
         Me.cboFilterEntity.SetQuerry = Nothing

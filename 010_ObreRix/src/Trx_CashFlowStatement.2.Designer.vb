@@ -1,5 +1,5 @@
 Partial Class Trx_CashFlowStatement
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents tabpCashFlowMovement As System.Windows.Forms.TabPage
     Friend WithEvents bpnlCashFlowMovement As VbPowerPack.BlendPanel

@@ -1,5 +1,5 @@
 Partial Class Trx_CashFlowStatement
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents cboMainCat As DrateTix.FMerge_LookUp
     Friend WithEvents lblMainCategory As System.Windows.Forms.Label

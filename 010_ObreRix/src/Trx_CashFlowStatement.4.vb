@@ -6,7 +6,7 @@ Imports Microsoft.Reporting.WinForms
 Imports DrateTix
 
 Partial Public Class Trx_CashFlowStatement
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
 #Region " Constants "
 

@@ -3,7 +3,7 @@ Imports FMergeBusiness.clsCommon
 Imports Microsoft.Reporting.WinForms
 
 Partial Public Class Trx_CashFlowStatement
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Constructor"
     '================================

@@ -5,7 +5,7 @@ Imports FMergeControl.StringDefinition
 Imports Microsoft.VisualBasic.ControlChars
 
 Partial Public Class Trx_CashFlowStatement
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "     --------------------------------- EXPORT ------------------------------"
 

@@ -1,5 +1,5 @@
 Partial Class Trx_CashFlowStatement
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -266,7 +266,7 @@ Partial Class Trx_CashFlowStatement
         'txtCashFlowTotal
         '
         Me.txtCashFlowTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtCashFlowTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtCashFlowTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCashFlowTotal.DecimalPoint = 0
         Me.txtCashFlowTotal.Enabled = False
         Me.txtCashFlowTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -337,7 +337,7 @@ Partial Class Trx_CashFlowStatement
         'txtTransferTotal
         '
         Me.txtTransferTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtTransferTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtTransferTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTransferTotal.DecimalPoint = 0
         Me.txtTransferTotal.Enabled = False
         Me.txtTransferTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -420,7 +420,7 @@ Partial Class Trx_CashFlowStatement
         'txtIncomeTotal
         '
         Me.txtIncomeTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtIncomeTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtIncomeTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtIncomeTotal.DecimalPoint = 0
         Me.txtIncomeTotal.Enabled = False
         Me.txtIncomeTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -502,7 +502,7 @@ Partial Class Trx_CashFlowStatement
         'txtMIAcqDispTotal
         '
         Me.txtMIAcqDispTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtMIAcqDispTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMIAcqDispTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMIAcqDispTotal.DecimalPoint = 0
         Me.txtMIAcqDispTotal.Enabled = False
         Me.txtMIAcqDispTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -661,7 +661,7 @@ Partial Class Trx_CashFlowStatement
         '
         Me.txtCashFlowSubGroupForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtCashFlowSubGroupForex.BackColor = System.Drawing.Color.White
-        Me.txtCashFlowSubGroupForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtCashFlowSubGroupForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCashFlowSubGroupForex.DecimalPoint = 0
         Me.txtCashFlowSubGroupForex.Enabled = False
         Me.txtCashFlowSubGroupForex.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -816,7 +816,7 @@ Partial Class Trx_CashFlowStatement
         'txtReconciliationMIAcqDisp
         '
         Me.txtReconciliationMIAcqDisp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtReconciliationMIAcqDisp.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtReconciliationMIAcqDisp.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtReconciliationMIAcqDisp.DecimalPoint = 0
         Me.txtReconciliationMIAcqDisp.Enabled = False
         Me.txtReconciliationMIAcqDisp.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -831,7 +831,7 @@ Partial Class Trx_CashFlowStatement
         'txtReconciliationNonCash
         '
         Me.txtReconciliationNonCash.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtReconciliationNonCash.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtReconciliationNonCash.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtReconciliationNonCash.DecimalPoint = 0
         Me.txtReconciliationNonCash.Enabled = False
         Me.txtReconciliationNonCash.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -846,7 +846,7 @@ Partial Class Trx_CashFlowStatement
         'txtReconciliationTrf
         '
         Me.txtReconciliationTrf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtReconciliationTrf.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtReconciliationTrf.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtReconciliationTrf.DecimalPoint = 0
         Me.txtReconciliationTrf.Enabled = False
         Me.txtReconciliationTrf.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -861,7 +861,7 @@ Partial Class Trx_CashFlowStatement
         'txtReconciliationMovement
         '
         Me.txtReconciliationMovement.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtReconciliationMovement.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtReconciliationMovement.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtReconciliationMovement.DecimalPoint = 0
         Me.txtReconciliationMovement.Enabled = False
         Me.txtReconciliationMovement.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -877,7 +877,7 @@ Partial Class Trx_CashFlowStatement
         '
         Me.txtCashFlowForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtCashFlowForex.BackColor = System.Drawing.Color.White
-        Me.txtCashFlowForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtCashFlowForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCashFlowForex.DecimalPoint = 0
         Me.txtCashFlowForex.Enabled = False
         Me.txtCashFlowForex.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -904,7 +904,7 @@ Partial Class Trx_CashFlowStatement
         '
         Me.txtForexTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtForexTotal.BackColor = System.Drawing.Color.White
-        Me.txtForexTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtForexTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtForexTotal.DecimalPoint = 0
         Me.txtForexTotal.Enabled = False
         Me.txtForexTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -940,7 +940,7 @@ Partial Class Trx_CashFlowStatement
         '
         Me.txtTBForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtTBForex.BackColor = System.Drawing.Color.White
-        Me.txtTBForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtTBForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBForex.DecimalPoint = 0
         Me.txtTBForex.Enabled = False
         Me.txtTBForex.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -966,7 +966,7 @@ Partial Class Trx_CashFlowStatement
         '
         Me.txtReconciliationAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtReconciliationAmt.BackColor = System.Drawing.Color.White
-        Me.txtReconciliationAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtReconciliationAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtReconciliationAmt.DecimalPoint = 0
         Me.txtReconciliationAmt.Enabled = False
         Me.txtReconciliationAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1065,7 +1065,7 @@ Partial Class Trx_CashFlowStatement
         'txtEndPreAcq
         '
         Me.txtEndPreAcq.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtEndPreAcq.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtEndPreAcq.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtEndPreAcq.DecimalPoint = 0
         Me.txtEndPreAcq.Enabled = False
         Me.txtEndPreAcq.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1090,7 +1090,7 @@ Partial Class Trx_CashFlowStatement
         'txtDisposalBegin
         '
         Me.txtDisposalBegin.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtDisposalBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtDisposalBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDisposalBegin.DecimalPoint = 0
         Me.txtDisposalBegin.Enabled = False
         Me.txtDisposalBegin.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1161,7 +1161,7 @@ Partial Class Trx_CashFlowStatement
         'txtTotalEnd
         '
         Me.txtTotalEnd.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtTotalEnd.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtTotalEnd.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalEnd.DecimalPoint = 0
         Me.txtTotalEnd.Enabled = False
         Me.txtTotalEnd.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1176,7 +1176,7 @@ Partial Class Trx_CashFlowStatement
         'txtDisposal
         '
         Me.txtDisposal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtDisposal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtDisposal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDisposal.DecimalPoint = 0
         Me.txtDisposal.Enabled = False
         Me.txtDisposal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1191,7 +1191,7 @@ Partial Class Trx_CashFlowStatement
         'txtPreAcqBegin
         '
         Me.txtPreAcqBegin.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtPreAcqBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtPreAcqBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPreAcqBegin.DecimalPoint = 0
         Me.txtPreAcqBegin.Enabled = False
         Me.txtPreAcqBegin.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1206,7 +1206,7 @@ Partial Class Trx_CashFlowStatement
         'txtForexCurrentJournalEntries
         '
         Me.txtForexCurrentJournalEntries.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtForexCurrentJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtForexCurrentJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtForexCurrentJournalEntries.DecimalPoint = 0
         Me.txtForexCurrentJournalEntries.Enabled = False
         Me.txtForexCurrentJournalEntries.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1221,7 +1221,7 @@ Partial Class Trx_CashFlowStatement
         'txtForexReconTotal
         '
         Me.txtForexReconTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtForexReconTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtForexReconTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtForexReconTotal.DecimalPoint = 0
         Me.txtForexReconTotal.Enabled = False
         Me.txtForexReconTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1236,7 +1236,7 @@ Partial Class Trx_CashFlowStatement
         'txtForexVariance
         '
         Me.txtForexVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtForexVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtForexVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtForexVariance.DecimalPoint = 0
         Me.txtForexVariance.Enabled = False
         Me.txtForexVariance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1251,7 +1251,7 @@ Partial Class Trx_CashFlowStatement
         'txtForexTBEndPeriod
         '
         Me.txtForexTBEndPeriod.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtForexTBEndPeriod.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtForexTBEndPeriod.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtForexTBEndPeriod.DecimalPoint = 0
         Me.txtForexTBEndPeriod.Enabled = False
         Me.txtForexTBEndPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1266,7 +1266,7 @@ Partial Class Trx_CashFlowStatement
         'txtForexJournalEntries
         '
         Me.txtForexJournalEntries.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtForexJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtForexJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtForexJournalEntries.DecimalPoint = 0
         Me.txtForexJournalEntries.Enabled = False
         Me.txtForexJournalEntries.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1291,7 +1291,7 @@ Partial Class Trx_CashFlowStatement
         'txtJournalEntriesEnd
         '
         Me.txtJournalEntriesEnd.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtJournalEntriesEnd.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtJournalEntriesEnd.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtJournalEntriesEnd.DecimalPoint = 0
         Me.txtJournalEntriesEnd.Enabled = False
         Me.txtJournalEntriesEnd.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1315,7 +1315,7 @@ Partial Class Trx_CashFlowStatement
         'txtTotalBegin
         '
         Me.txtTotalBegin.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtTotalBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtTotalBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalBegin.DecimalPoint = 0
         Me.txtTotalBegin.Enabled = False
         Me.txtTotalBegin.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1330,7 +1330,7 @@ Partial Class Trx_CashFlowStatement
         'txtVariance
         '
         Me.txtVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtVariance.DecimalPoint = 0
         Me.txtVariance.Enabled = False
         Me.txtVariance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1365,7 +1365,7 @@ Partial Class Trx_CashFlowStatement
         'txtTBEndPeriod
         '
         Me.txtTBEndPeriod.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtTBEndPeriod.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtTBEndPeriod.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBEndPeriod.DecimalPoint = 0
         Me.txtTBEndPeriod.Enabled = False
         Me.txtTBEndPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1390,7 +1390,7 @@ Partial Class Trx_CashFlowStatement
         'txtJournalEntries
         '
         Me.txtJournalEntries.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtJournalEntries.DecimalPoint = 0
         Me.txtJournalEntries.Enabled = False
         Me.txtJournalEntries.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1415,7 +1415,7 @@ Partial Class Trx_CashFlowStatement
         'txtTBBegin
         '
         Me.txtTBBegin.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtTBBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtTBBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBBegin.DecimalPoint = 0
         Me.txtTBBegin.Enabled = False
         Me.txtTBBegin.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1466,7 +1466,7 @@ Partial Class Trx_CashFlowStatement
         'txtAmount
         '
         Me.txtAmount.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtAmount.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtAmount.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAmount.DecimalPoint = 0
         Me.txtAmount.Enabled = False
         Me.txtAmount.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1495,7 +1495,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboCashFlowHeader.assemblyName = Nothing
         Me.cboCashFlowHeader.BackColor = System.Drawing.Color.Transparent
         Me.cboCashFlowHeader.ConnectionString = Nothing
-        Me.cboCashFlowHeader.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboCashFlowHeader.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCashFlowHeader.DecimalPoint = 0
         Me.cboCashFlowHeader.IncludeField = Nothing
         Me.cboCashFlowHeader.IncludeID = False
@@ -1504,7 +1504,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboCashFlowHeader.MaxLength = Nothing
         Me.cboCashFlowHeader.Name = "cboCashFlowHeader"
         Me.cboCashFlowHeader.OrderBy = Nothing
-        Me.cboCashFlowHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboCashFlowHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCashFlowHeader.ReturnValue = Nothing
         Me.cboCashFlowHeader.RowsPerPage = 0
         Me.cboCashFlowHeader.SetQuerry = Nothing
@@ -1522,7 +1522,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboTransactionDesc.assemblyName = "ObreRix"
         Me.cboTransactionDesc.BackColor = System.Drawing.Color.Transparent
         Me.cboTransactionDesc.ConnectionString = Nothing
-        Me.cboTransactionDesc.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboTransactionDesc.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTransactionDesc.DecimalPoint = 0
         Me.cboTransactionDesc.IncludeField = Nothing
         Me.cboTransactionDesc.IncludeID = False
@@ -1531,7 +1531,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboTransactionDesc.MaxLength = Nothing
         Me.cboTransactionDesc.Name = "cboTransactionDesc"
         Me.cboTransactionDesc.OrderBy = Nothing
-        Me.cboTransactionDesc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboTransactionDesc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTransactionDesc.ReturnValue = Nothing
         Me.cboTransactionDesc.RowsPerPage = 0
         Me.cboTransactionDesc.SetQuerry = Nothing
@@ -1620,7 +1620,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -1629,7 +1629,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -1656,7 +1656,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboGroup.assemblyName = "ObreRix"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -1665,7 +1665,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -1692,7 +1692,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -1701,7 +1701,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All_With_Distinct_ID
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -1728,7 +1728,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboMainCat.assemblyName = "ObreRix"
         Me.cboMainCat.BackColor = System.Drawing.Color.Transparent
         Me.cboMainCat.ConnectionString = Nothing
-        Me.cboMainCat.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboMainCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMainCat.DecimalPoint = 0
         Me.cboMainCat.IncludeField = Nothing
         Me.cboMainCat.IncludeID = False
@@ -1737,7 +1737,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboMainCat.MaxLength = Nothing
         Me.cboMainCat.Name = "cboMainCat"
         Me.cboMainCat.OrderBy = Nothing
-        Me.cboMainCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboMainCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMainCat.ReturnValue = Nothing
         Me.cboMainCat.RowsPerPage = 0
         Me.cboMainCat.SetQuerry = Nothing
@@ -1764,7 +1764,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboSubCat.assemblyName = "ObreRix"
         Me.cboSubCat.BackColor = System.Drawing.Color.Transparent
         Me.cboSubCat.ConnectionString = Nothing
-        Me.cboSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSubCat.DecimalPoint = 0
         Me.cboSubCat.IncludeField = Nothing
         Me.cboSubCat.IncludeID = False
@@ -1773,7 +1773,7 @@ Partial Class Trx_CashFlowStatement
         Me.cboSubCat.MaxLength = Nothing
         Me.cboSubCat.Name = "cboSubCat"
         Me.cboSubCat.OrderBy = Nothing
-        Me.cboSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSubCat.ReturnValue = Nothing
         Me.cboSubCat.RowsPerPage = 0
         Me.cboSubCat.SetQuerry = Nothing
@@ -1825,7 +1825,7 @@ Partial Class Trx_CashFlowStatement
         'txtTotal
         '
         Me.txtTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotal.DecimalPoint = 0
         Me.txtTotal.Enabled = False
         Me.txtTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1839,7 +1839,7 @@ Partial Class Trx_CashFlowStatement
         'txtCashFlowRate
         '
         Me.txtCashFlowRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtCashFlowRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtCashFlowRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCashFlowRate.DecimalPoint = 0
         Me.txtCashFlowRate.Enabled = False
         Me.txtCashFlowRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1863,7 +1863,7 @@ Partial Class Trx_CashFlowStatement
         'txtReconTotal
         '
         Me.txtReconTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtReconTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtReconTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtReconTotal.DecimalPoint = 0
         Me.txtReconTotal.Enabled = False
         Me.txtReconTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1886,7 +1886,7 @@ Partial Class Trx_CashFlowStatement
         'txtBeginTotal
         '
         Me.txtBeginTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtBeginTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtBeginTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtBeginTotal.DecimalPoint = 0
         Me.txtBeginTotal.Enabled = False
         Me.txtBeginTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1900,7 +1900,7 @@ Partial Class Trx_CashFlowStatement
         'txtEndJournalEntries
         '
         Me.txtEndJournalEntries.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtEndJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtEndJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtEndJournalEntries.DecimalPoint = 0
         Me.txtEndJournalEntries.Enabled = False
         Me.txtEndJournalEntries.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1914,7 +1914,7 @@ Partial Class Trx_CashFlowStatement
         'txtEndTotal
         '
         Me.txtEndTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtEndTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtEndTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtEndTotal.DecimalPoint = 0
         Me.txtEndTotal.Enabled = False
         Me.txtEndTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1928,7 +1928,7 @@ Partial Class Trx_CashFlowStatement
         'txtOpenDisposal
         '
         Me.txtOpenDisposal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtOpenDisposal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtOpenDisposal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtOpenDisposal.DecimalPoint = 0
         Me.txtOpenDisposal.Enabled = False
         Me.txtOpenDisposal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1952,7 +1952,7 @@ Partial Class Trx_CashFlowStatement
         'txtBeginDisposal
         '
         Me.txtBeginDisposal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtBeginDisposal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtBeginDisposal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtBeginDisposal.DecimalPoint = 0
         Me.txtBeginDisposal.Enabled = False
         Me.txtBeginDisposal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

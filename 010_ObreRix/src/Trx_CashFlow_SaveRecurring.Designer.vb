@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_CashFlow_SaveRecurring
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -55,7 +55,7 @@ Partial Class Trx_CashFlow_SaveRecurring
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.varString
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(169, 40)
         Me.txtCode.MaxLength = 20
         Me.txtCode.Name = "txtCode"
@@ -75,7 +75,7 @@ Partial Class Trx_CashFlow_SaveRecurring
         '
         'txtDescription
         '
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.varString
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(169, 72)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

@@ -152,7 +152,7 @@ Partial Class Trx_CashFlow_Template
         Me.cboSubCat.assemblyName = "ObreRix"
         Me.cboSubCat.BackColor = System.Drawing.Color.Transparent
         Me.cboSubCat.ConnectionString = Nothing
-        Me.cboSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSubCat.DecimalPoint = 0
         Me.cboSubCat.IncludeField = Nothing
         Me.cboSubCat.IncludeID = False
@@ -161,7 +161,7 @@ Partial Class Trx_CashFlow_Template
         Me.cboSubCat.MaxLength = Nothing
         Me.cboSubCat.Name = "cboSubCat"
         Me.cboSubCat.OrderBy = Nothing
-        Me.cboSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NoRestriction
+        Me.cboSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSubCat.ReturnValue = Nothing
         Me.cboSubCat.RowsPerPage = 0
         Me.cboSubCat.SetQuerry = Nothing
@@ -188,7 +188,7 @@ Partial Class Trx_CashFlow_Template
         Me.cboMainCat.assemblyName = "ObreRix"
         Me.cboMainCat.BackColor = System.Drawing.Color.Transparent
         Me.cboMainCat.ConnectionString = Nothing
-        Me.cboMainCat.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboMainCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMainCat.DecimalPoint = 0
         Me.cboMainCat.IncludeField = Nothing
         Me.cboMainCat.IncludeID = False
@@ -197,7 +197,7 @@ Partial Class Trx_CashFlow_Template
         Me.cboMainCat.MaxLength = Nothing
         Me.cboMainCat.Name = "cboMainCat"
         Me.cboMainCat.OrderBy = Nothing
-        Me.cboMainCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NoRestriction
+        Me.cboMainCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMainCat.ReturnValue = Nothing
         Me.cboMainCat.RowsPerPage = 0
         Me.cboMainCat.SetQuerry = Nothing
@@ -244,8 +244,8 @@ Partial Class Trx_CashFlow_Template
         '
         'txtCashFlowTotal
         '
-        Me.txtCashFlowTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.MinusNone
-        Me.txtCashFlowTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtCashFlowTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtCashFlowTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCashFlowTotal.DecimalPoint = 0
         Me.txtCashFlowTotal.Enabled = False
         Me.txtCashFlowTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -304,8 +304,8 @@ Partial Class Trx_CashFlow_Template
         '
         'txtTransferTotal
         '
-        Me.txtTransferTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.MinusNone
-        Me.txtTransferTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtTransferTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTransferTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTransferTotal.DecimalPoint = 0
         Me.txtTransferTotal.Enabled = False
         Me.txtTransferTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -363,8 +363,8 @@ Partial Class Trx_CashFlow_Template
         '
         'txtIncomeTotal
         '
-        Me.txtIncomeTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.MinusNone
-        Me.txtIncomeTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtIncomeTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtIncomeTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtIncomeTotal.DecimalPoint = 0
         Me.txtIncomeTotal.Enabled = False
         Me.txtIncomeTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -432,8 +432,8 @@ Partial Class Trx_CashFlow_Template
         '
         'txMIAcqDispTotal
         '
-        Me.txMIAcqDispTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.MinusNone
-        Me.txMIAcqDispTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txMIAcqDispTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txMIAcqDispTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txMIAcqDispTotal.DecimalPoint = 0
         Me.txMIAcqDispTotal.Enabled = False
         Me.txMIAcqDispTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -508,7 +508,7 @@ Partial Class Trx_CashFlow_Template
         Me.cboCashFlowHeader.assemblyName = Nothing
         Me.cboCashFlowHeader.BackColor = System.Drawing.Color.Transparent
         Me.cboCashFlowHeader.ConnectionString = Nothing
-        Me.cboCashFlowHeader.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboCashFlowHeader.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCashFlowHeader.DecimalPoint = 0
         Me.cboCashFlowHeader.IncludeField = Nothing
         Me.cboCashFlowHeader.IncludeID = False
@@ -517,7 +517,7 @@ Partial Class Trx_CashFlow_Template
         Me.cboCashFlowHeader.MaxLength = Nothing
         Me.cboCashFlowHeader.Name = "cboCashFlowHeader"
         Me.cboCashFlowHeader.OrderBy = Nothing
-        Me.cboCashFlowHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NoRestriction
+        Me.cboCashFlowHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCashFlowHeader.ReturnValue = Nothing
         Me.cboCashFlowHeader.RowsPerPage = 0
         Me.cboCashFlowHeader.SetQuerry = Nothing
@@ -535,7 +535,7 @@ Partial Class Trx_CashFlow_Template
         Me.cboTransactionDesc.assemblyName = "ObreRix"
         Me.cboTransactionDesc.BackColor = System.Drawing.Color.Transparent
         Me.cboTransactionDesc.ConnectionString = Nothing
-        Me.cboTransactionDesc.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboTransactionDesc.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTransactionDesc.DecimalPoint = 0
         Me.cboTransactionDesc.IncludeField = Nothing
         Me.cboTransactionDesc.IncludeID = False
@@ -544,7 +544,7 @@ Partial Class Trx_CashFlow_Template
         Me.cboTransactionDesc.MaxLength = Nothing
         Me.cboTransactionDesc.Name = "cboTransactionDesc"
         Me.cboTransactionDesc.OrderBy = Nothing
-        Me.cboTransactionDesc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NoRestriction
+        Me.cboTransactionDesc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTransactionDesc.ReturnValue = Nothing
         Me.cboTransactionDesc.RowsPerPage = 0
         Me.cboTransactionDesc.SetQuerry = Nothing
@@ -586,7 +586,7 @@ Partial Class Trx_CashFlow_Template
         '
         'txtDescription
         '
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.Normal
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(161, 51)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -605,7 +605,7 @@ Partial Class Trx_CashFlow_Template
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.Normal
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(161, 29)
         Me.txtCode.MaxLength = 20
         Me.txtCode.Name = "txtCode"
@@ -620,7 +620,7 @@ Partial Class Trx_CashFlow_Template
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -629,7 +629,7 @@ Partial Class Trx_CashFlow_Template
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NoRestriction
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -656,7 +656,7 @@ Partial Class Trx_CashFlow_Template
         Me.cboGroup.assemblyName = "ObreRix"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -665,7 +665,7 @@ Partial Class Trx_CashFlow_Template
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NoRestriction
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing

@@ -161,8 +161,8 @@ Partial Class Trx_Entity_InvestingCo
         '
         'txtNoofShare
         '
-        Me.txtNoofShare.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative_Not_Allowed
-        Me.txtNoofShare.DataType = DrateTix.FMerge_NumberBox.intDataType.Int
+        Me.txtNoofShare.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtNoofShare.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtNoofShare.DecimalPoint = 0
         Me.txtNoofShare.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtNoofShare.Location = New System.Drawing.Point(330, 319)
@@ -175,8 +175,8 @@ Partial Class Trx_Entity_InvestingCo
         '
         'txtTotalShare
         '
-        Me.txtTotalShare.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative_Not_Allowed
-        Me.txtTotalShare.DataType = DrateTix.FMerge_NumberBox.intDataType.Int
+        Me.txtTotalShare.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalShare.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtTotalShare.DecimalPoint = 0
         Me.txtTotalShare.Enabled = False
         Me.txtTotalShare.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -283,7 +283,7 @@ Partial Class Trx_Entity_InvestingCo
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.AllData
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -321,7 +321,7 @@ Partial Class Trx_Entity_InvestingCo
         Me.cboInvestingCo.MaxLength = Nothing
         Me.cboInvestingCo.Name = "cboInvestingCo"
         Me.cboInvestingCo.OrderBy = Nothing
-        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.AllData
+        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCo.ReturnValue = Nothing
         Me.cboInvestingCo.RowsPerPage = 0
         Me.cboInvestingCo.SetQuerry = Nothing
@@ -381,7 +381,7 @@ Partial Class Trx_Entity_InvestingCo
         Me.cboInvestingCompanyName.MaxLength = Nothing
         Me.cboInvestingCompanyName.Name = "cboInvestingCompanyName"
         Me.cboInvestingCompanyName.OrderBy = Nothing
-        Me.cboInvestingCompanyName.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.AllData
+        Me.cboInvestingCompanyName.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCompanyName.ReturnValue = Nothing
         Me.cboInvestingCompanyName.RowsPerPage = 0
         Me.cboInvestingCompanyName.SetQuerry = Nothing
@@ -415,8 +415,8 @@ Partial Class Trx_Entity_InvestingCo
         '
         'txtEntityAssociateCost
         '
-        Me.txtEntityAssociateCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative_Not_Allowed
-        Me.txtEntityAssociateCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Int
+        Me.txtEntityAssociateCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtEntityAssociateCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtEntityAssociateCost.DecimalPoint = 0
         Me.txtEntityAssociateCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtEntityAssociateCost.Location = New System.Drawing.Point(330, 387)
@@ -511,8 +511,8 @@ Partial Class Trx_Entity_InvestingCo
         '
         'txtTotalInvestmentCost
         '
-        Me.txtTotalInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative_Not_Allowed
-        Me.txtTotalInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Int
+        Me.txtTotalInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtTotalInvestmentCost.DecimalPoint = 0
         Me.txtTotalInvestmentCost.Enabled = False
         Me.txtTotalInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -526,8 +526,8 @@ Partial Class Trx_Entity_InvestingCo
         '
         'txtExchangeRate
         '
-        Me.txtExchangeRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative_Not_Allowed
-        Me.txtExchangeRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Float
+        Me.txtExchangeRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtExchangeRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtExchangeRate.DecimalPoint = 13
         Me.txtExchangeRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtExchangeRate.Location = New System.Drawing.Point(330, 414)

@@ -83,7 +83,7 @@ Partial Class Trx_Entity_Status
         Me.cboPeriod.assemblyName = Nothing
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -92,7 +92,7 @@ Partial Class Trx_Entity_Status
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.GET_CBOSTANDARD
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -120,7 +120,7 @@ Partial Class Trx_Entity_Status
         Me.cboGroup.assemblyName = "ObreRix"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -129,7 +129,7 @@ Partial Class Trx_Entity_Status
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.GET_CBOGROUPSTATUS
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -172,7 +172,7 @@ Partial Class Trx_Entity_Status
         '
         Me.txtNotYet.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtNotYet.BackColor = System.Drawing.Color.White
-        Me.txtNotYet.DataType = DrateTix.FMerge_NumberBox.intDataType.Num
+        Me.txtNotYet.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtNotYet.DecimalPoint = 0
         Me.txtNotYet.Enabled = False
         Me.txtNotYet.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -189,7 +189,7 @@ Partial Class Trx_Entity_Status
         '
         Me.txtImported.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtImported.BackColor = System.Drawing.Color.White
-        Me.txtImported.DataType = DrateTix.FMerge_NumberBox.intDataType.Num
+        Me.txtImported.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtImported.DecimalPoint = 0
         Me.txtImported.Enabled = False
         Me.txtImported.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

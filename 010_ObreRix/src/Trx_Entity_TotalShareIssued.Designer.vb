@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_Entity_TotalShareIssued
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -86,8 +86,8 @@ Partial Class Trx_Entity_TotalShareIssued
         '
         'txtTotalShare
         '
-        Me.txtTotalShare.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AsPositive
-        Me.txtTotalShare.DataType = DrateTix.FMerge_NumberBox.intDataType.WholeNumber
+        Me.txtTotalShare.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalShare.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtTotalShare.DecimalPoint = 0
         Me.txtTotalShare.Enabled = False
         Me.txtTotalShare.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -118,7 +118,7 @@ Partial Class Trx_Entity_TotalShareIssued
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -127,7 +127,7 @@ Partial Class Trx_Entity_TotalShareIssued
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Application
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing

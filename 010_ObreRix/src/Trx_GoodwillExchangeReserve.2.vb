@@ -1,7 +1,7 @@
 Imports FMergeBusiness
 
 Partial Public Class Trx_GoodwillExchangeReserve
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Private pclsWProcessOBTB As FMergeBusiness.clsWProcessOBTB
     Private iCurRow As Integer

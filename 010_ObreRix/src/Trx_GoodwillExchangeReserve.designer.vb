@@ -1,5 +1,5 @@
 Partial Class Trx_GoodwillExchangeReserve
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -189,7 +189,7 @@ Partial Class Trx_GoodwillExchangeReserve
         Me.cboPeriod.assemblyName = ""
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.cTypeChar
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -198,7 +198,7 @@ Partial Class Trx_GoodwillExchangeReserve
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.cLookUp
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -209,7 +209,7 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.cTypeChar
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Location = New System.Drawing.Point(463, 90)
         Me.txtRemarks.MaxLength = 100
         Me.txtRemarks.Multiline = True
@@ -234,7 +234,7 @@ Partial Class Trx_GoodwillExchangeReserve
         Me.cboGroup.assemblyName = "ObreRix"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.cTypeChar
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -243,7 +243,7 @@ Partial Class Trx_GoodwillExchangeReserve
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.cLookUp
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -298,7 +298,7 @@ Partial Class Trx_GoodwillExchangeReserve
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.cTypeChar
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -307,7 +307,7 @@ Partial Class Trx_GoodwillExchangeReserve
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.cLookUp
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -373,9 +373,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtAcqCompute
         '
-        Me.txtAcqCompute.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_Negative
+        Me.txtAcqCompute.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtAcqCompute.BackColor = System.Drawing.Color.White
-        Me.txtAcqCompute.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedDecimal
+        Me.txtAcqCompute.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAcqCompute.DecimalPoint = 7
         Me.txtAcqCompute.Enabled = False
         Me.txtAcqCompute.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -401,9 +401,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtAcqBalance
         '
-        Me.txtAcqBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_Negative
+        Me.txtAcqBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtAcqBalance.BackColor = System.Drawing.Color.White
-        Me.txtAcqBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedDecimal
+        Me.txtAcqBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAcqBalance.DecimalPoint = 7
         Me.txtAcqBalance.Enabled = False
         Me.txtAcqBalance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -427,9 +427,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtAcqCredit
         '
-        Me.txtAcqCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_Negative
+        Me.txtAcqCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtAcqCredit.BackColor = System.Drawing.Color.White
-        Me.txtAcqCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedDecimal
+        Me.txtAcqCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAcqCredit.DecimalPoint = 7
         Me.txtAcqCredit.Enabled = False
         Me.txtAcqCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -455,9 +455,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtAcqDebit
         '
-        Me.txtAcqDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_Negative
+        Me.txtAcqDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtAcqDebit.BackColor = System.Drawing.Color.White
-        Me.txtAcqDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedDecimal
+        Me.txtAcqDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAcqDebit.DecimalPoint = 7
         Me.txtAcqDebit.Enabled = False
         Me.txtAcqDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -545,9 +545,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtDispCompute
         '
-        Me.txtDispCompute.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_Negative
+        Me.txtDispCompute.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtDispCompute.BackColor = System.Drawing.Color.White
-        Me.txtDispCompute.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedDecimal
+        Me.txtDispCompute.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDispCompute.DecimalPoint = 7
         Me.txtDispCompute.Enabled = False
         Me.txtDispCompute.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -573,9 +573,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtDispBalance
         '
-        Me.txtDispBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_Negative
+        Me.txtDispBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtDispBalance.BackColor = System.Drawing.Color.White
-        Me.txtDispBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedDecimal
+        Me.txtDispBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDispBalance.DecimalPoint = 7
         Me.txtDispBalance.Enabled = False
         Me.txtDispBalance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -599,9 +599,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtDispCredit
         '
-        Me.txtDispCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_Negative
+        Me.txtDispCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtDispCredit.BackColor = System.Drawing.Color.White
-        Me.txtDispCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedDecimal
+        Me.txtDispCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDispCredit.DecimalPoint = 7
         Me.txtDispCredit.Enabled = False
         Me.txtDispCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -627,9 +627,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtDispDebit
         '
-        Me.txtDispDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_Negative
+        Me.txtDispDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtDispDebit.BackColor = System.Drawing.Color.White
-        Me.txtDispDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedDecimal
+        Me.txtDispDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDispDebit.DecimalPoint = 7
         Me.txtDispDebit.Enabled = False
         Me.txtDispDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -735,8 +735,8 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtGoodwillBeforeCompute
         '
-        Me.txtGoodwillBeforeCompute.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_only
-        Me.txtGoodwillBeforeCompute.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedNumeric
+        Me.txtGoodwillBeforeCompute.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtGoodwillBeforeCompute.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtGoodwillBeforeCompute.DecimalPoint = 0
         Me.txtGoodwillBeforeCompute.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtGoodwillBeforeCompute.Location = New System.Drawing.Point(248, 52)
@@ -750,9 +750,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtTotalDispBalance
         '
-        Me.txtTotalDispBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_only
+        Me.txtTotalDispBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtTotalDispBalance.BackColor = System.Drawing.Color.White
-        Me.txtTotalDispBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedNumeric
+        Me.txtTotalDispBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalDispBalance.DecimalPoint = 0
         Me.txtTotalDispBalance.Enabled = False
         Me.txtTotalDispBalance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -795,9 +795,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtTotalAcqBalance
         '
-        Me.txtTotalAcqBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_only
+        Me.txtTotalAcqBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtTotalAcqBalance.BackColor = System.Drawing.Color.White
-        Me.txtTotalAcqBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedNumeric
+        Me.txtTotalAcqBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalAcqBalance.DecimalPoint = 0
         Me.txtTotalAcqBalance.Enabled = False
         Me.txtTotalAcqBalance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -849,9 +849,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtGoodwillResult
         '
-        Me.txtGoodwillResult.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_only
+        Me.txtGoodwillResult.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtGoodwillResult.BackColor = System.Drawing.Color.White
-        Me.txtGoodwillResult.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedDecimal
+        Me.txtGoodwillResult.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtGoodwillResult.DecimalPoint = 2
         Me.txtGoodwillResult.Enabled = False
         Me.txtGoodwillResult.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -872,7 +872,7 @@ Partial Class Trx_GoodwillExchangeReserve
         Me.cboGoodwill.assemblyName = "ObreRix"
         Me.cboGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboGoodwill.ConnectionString = Nothing
-        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.cTypeChar
+        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGoodwill.DecimalPoint = 0
         Me.cboGoodwill.IncludeField = Nothing
         Me.cboGoodwill.IncludeID = False
@@ -881,7 +881,7 @@ Partial Class Trx_GoodwillExchangeReserve
         Me.cboGoodwill.MaxLength = Nothing
         Me.cboGoodwill.Name = "cboGoodwill"
         Me.cboGoodwill.OrderBy = Nothing
-        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.cLookUp
+        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGoodwill.ReturnValue = Nothing
         Me.cboGoodwill.RowsPerPage = 0
         Me.cboGoodwill.SetQuerry = Nothing
@@ -892,9 +892,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtOpening
         '
-        Me.txtOpening.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_only
+        Me.txtOpening.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtOpening.BackColor = System.Drawing.Color.White
-        Me.txtOpening.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedNumeric
+        Me.txtOpening.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtOpening.DecimalPoint = 0
         Me.txtOpening.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtOpening.Location = New System.Drawing.Point(621, 48)
@@ -915,9 +915,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtTotalGoodwill
         '
-        Me.txtTotalGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_Negative
+        Me.txtTotalGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtTotalGoodwill.BackColor = System.Drawing.Color.White
-        Me.txtTotalGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedDecimal
+        Me.txtTotalGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalGoodwill.DecimalPoint = 7
         Me.txtTotalGoodwill.Enabled = False
         Me.txtTotalGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -961,8 +961,8 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtGoodwillWrittenOff
         '
-        Me.txtGoodwillWrittenOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_only
-        Me.txtGoodwillWrittenOff.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedNumeric
+        Me.txtGoodwillWrittenOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtGoodwillWrittenOff.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtGoodwillWrittenOff.DecimalPoint = 0
         Me.txtGoodwillWrittenOff.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtGoodwillWrittenOff.Location = New System.Drawing.Point(621, 115)
@@ -974,8 +974,8 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtGoodwillAmortised
         '
-        Me.txtGoodwillAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_only
-        Me.txtGoodwillAmortised.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedNumeric
+        Me.txtGoodwillAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtGoodwillAmortised.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtGoodwillAmortised.DecimalPoint = 0
         Me.txtGoodwillAmortised.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtGoodwillAmortised.Location = New System.Drawing.Point(621, 93)
@@ -987,9 +987,9 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtPreviousGoodwill
         '
-        Me.txtPreviousGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_Negative
+        Me.txtPreviousGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtPreviousGoodwill.BackColor = System.Drawing.Color.White
-        Me.txtPreviousGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedDecimal
+        Me.txtPreviousGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPreviousGoodwill.DecimalPoint = 7
         Me.txtPreviousGoodwill.Enabled = False
         Me.txtPreviousGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1039,8 +1039,8 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'numPreviousClosingRate
         '
-        Me.numPreviousClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_Negative
-        Me.numPreviousClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedDecimal
+        Me.numPreviousClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numPreviousClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numPreviousClosingRate.DecimalPoint = 13
         Me.numPreviousClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numPreviousClosingRate.Location = New System.Drawing.Point(743, 26)
@@ -1052,7 +1052,7 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'numPreviousClosingDesc
         '
-        Me.numPreviousClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.cTypeChar
+        Me.numPreviousClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numPreviousClosingDesc.Enabled = False
         Me.numPreviousClosingDesc.Location = New System.Drawing.Point(592, 26)
         Me.numPreviousClosingDesc.Name = "numPreviousClosingDesc"
@@ -1062,7 +1062,7 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'numPreviousClosingCode
         '
-        Me.numPreviousClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.cTypeChar
+        Me.numPreviousClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numPreviousClosingCode.Enabled = False
         Me.numPreviousClosingCode.Location = New System.Drawing.Point(525, 26)
         Me.numPreviousClosingCode.Name = "numPreviousClosingCode"
@@ -1081,8 +1081,8 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'numCurrentClosingRate
         '
-        Me.numCurrentClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.cPositive_Negative
-        Me.numCurrentClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.cTypedDecimal
+        Me.numCurrentClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numCurrentClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCurrentClosingRate.DecimalPoint = 13
         Me.numCurrentClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numCurrentClosingRate.Location = New System.Drawing.Point(743, 3)
@@ -1094,7 +1094,7 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'numCurrentClosingDesc
         '
-        Me.numCurrentClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.cTypeChar
+        Me.numCurrentClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numCurrentClosingDesc.Enabled = False
         Me.numCurrentClosingDesc.Location = New System.Drawing.Point(592, 3)
         Me.numCurrentClosingDesc.Name = "numCurrentClosingDesc"
@@ -1104,7 +1104,7 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'numCurrentClosingCode
         '
-        Me.numCurrentClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.cTypeChar
+        Me.numCurrentClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numCurrentClosingCode.Enabled = False
         Me.numCurrentClosingCode.Location = New System.Drawing.Point(525, 3)
         Me.numCurrentClosingCode.Name = "numCurrentClosingCode"
@@ -1123,7 +1123,7 @@ Partial Class Trx_GoodwillExchangeReserve
         '
         'txtDescription
         '
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.cTypeChar
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(463, 68)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

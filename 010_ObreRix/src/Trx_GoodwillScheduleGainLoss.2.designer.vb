@@ -4,7 +4,7 @@ Imports DrateTix
 Imports FMergeControl
 
 Partial Class Trx_GoodwillScheduleGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents lblEntitySelection As System.Windows.Forms.Label
     Friend WithEvents lblEntitySelectionLine As System.Windows.Forms.Label

@@ -5,7 +5,7 @@ Imports FMergeBusiness
 Imports Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
 
 Partial Public Class Trx_GoodwillScheduleGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Private pclsJournal As New clsJournalEntry
     Private pclsTrxGoodwillScheduleMain As New clsTrxGoodwillScheduleMain

@@ -1,5 +1,5 @@
 Partial Class Trx_GoodwillScheduleGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents numWriteOffTax As DrateTix.FMerge_NumberBox
     Friend WithEvents lblGainLossNCIPortion As System.Windows.Forms.Label

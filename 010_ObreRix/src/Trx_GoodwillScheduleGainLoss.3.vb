@@ -1,7 +1,7 @@
 Imports FMergeBusiness.clsData
 
 Partial Public Class Trx_GoodwillScheduleGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'To count the no of click on the new button
 

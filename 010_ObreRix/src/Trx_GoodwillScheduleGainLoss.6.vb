@@ -2,7 +2,7 @@ Imports FMergeBusiness
 Imports FMergeControl
 
 Partial Public Class Trx_GoodwillScheduleGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     ''' <summary>
     ''' Runs three validation passes, gathers amounts and account codes, saves, and resets the

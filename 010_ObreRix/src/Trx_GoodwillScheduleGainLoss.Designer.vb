@@ -1,5 +1,5 @@
 Partial Class Trx_GoodwillScheduleGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -318,7 +318,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboType.assemblyName = "ObreRix"
         Me.cboType.BackColor = System.Drawing.Color.Transparent
         Me.cboType.ConnectionString = Nothing
-        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboType.DecimalPoint = 0
         Me.cboType.IncludeField = Nothing
         Me.cboType.IncludeID = False
@@ -327,7 +327,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboType.MaxLength = Nothing
         Me.cboType.Name = "cboType"
         Me.cboType.OrderBy = Nothing
-        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboType.ReturnValue = Nothing
         Me.cboType.RowsPerPage = 0
         Me.cboType.SetQuerry = Nothing
@@ -382,7 +382,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -391,7 +391,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -450,7 +450,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numTB1TotalCredit
         '
-        Me.numTB1TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numTB1TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB1TotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB1TotalCredit.DecimalPoint = 7
         Me.numTB1TotalCredit.Enabled = False
@@ -473,7 +473,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numTB1TotalDebit
         '
-        Me.numTB1TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numTB1TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB1TotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB1TotalDebit.DecimalPoint = 7
         Me.numTB1TotalDebit.Enabled = False
@@ -496,7 +496,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numTB1AvrRate
         '
-        Me.numTB1AvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numTB1AvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB1AvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB1AvrRate.DecimalPoint = 13
         Me.numTB1AvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -518,7 +518,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numTB1ClosingRate
         '
-        Me.numTB1ClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numTB1ClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB1ClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB1ClosingRate.DecimalPoint = 13
         Me.numTB1ClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -563,7 +563,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numTB2TotalCredit
         '
-        Me.numTB2TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numTB2TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB2TotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB2TotalCredit.DecimalPoint = 7
         Me.numTB2TotalCredit.Enabled = False
@@ -586,7 +586,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numTB2TotalDebit
         '
-        Me.numTB2TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numTB2TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB2TotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB2TotalDebit.DecimalPoint = 7
         Me.numTB2TotalDebit.Enabled = False
@@ -609,7 +609,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numTB2AvrRate
         '
-        Me.numTB2AvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numTB2AvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB2AvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB2AvrRate.DecimalPoint = 13
         Me.numTB2AvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -631,7 +631,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numTB2ClosingRate
         '
-        Me.numTB2ClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numTB2ClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB2ClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB2ClosingRate.DecimalPoint = 13
         Me.numTB2ClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -691,8 +691,8 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numRemeasureGainLossAmt
         '
-        Me.numRemeasureGainLossAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numRemeasureGainLossAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numRemeasureGainLossAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemeasureGainLossAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemeasureGainLossAmt.DecimalPoint = 0
         Me.numRemeasureGainLossAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemeasureGainLossAmt.Location = New System.Drawing.Point(372, 151)
@@ -710,7 +710,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboPMDispInvestmentSubsi.assemblyName = "ObreRix"
         Me.cboPMDispInvestmentSubsi.BackColor = System.Drawing.Color.Transparent
         Me.cboPMDispInvestmentSubsi.ConnectionString = Nothing
-        Me.cboPMDispInvestmentSubsi.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboPMDispInvestmentSubsi.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPMDispInvestmentSubsi.DecimalPoint = 0
         Me.cboPMDispInvestmentSubsi.IncludeField = Nothing
         Me.cboPMDispInvestmentSubsi.IncludeID = False
@@ -719,7 +719,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboPMDispInvestmentSubsi.MaxLength = Nothing
         Me.cboPMDispInvestmentSubsi.Name = "cboPMDispInvestmentSubsi"
         Me.cboPMDispInvestmentSubsi.OrderBy = Nothing
-        Me.cboPMDispInvestmentSubsi.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboPMDispInvestmentSubsi.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPMDispInvestmentSubsi.ReturnValue = Nothing
         Me.cboPMDispInvestmentSubsi.RowsPerPage = 0
         Me.cboPMDispInvestmentSubsi.SetQuerry = Nothing
@@ -771,7 +771,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numGoodwillImpairmentAmt
         '
-        Me.numGoodwillImpairmentAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numGoodwillImpairmentAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numGoodwillImpairmentAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numGoodwillImpairmentAmt.DecimalPoint = 0
         Me.numGoodwillImpairmentAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -790,7 +790,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboPiecemealGoodwill.assemblyName = "ObreRix"
         Me.cboPiecemealGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboPiecemealGoodwill.ConnectionString = Nothing
-        Me.cboPiecemealGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboPiecemealGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPiecemealGoodwill.DecimalPoint = 0
         Me.cboPiecemealGoodwill.IncludeField = Nothing
         Me.cboPiecemealGoodwill.IncludeID = False
@@ -799,7 +799,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboPiecemealGoodwill.MaxLength = Nothing
         Me.cboPiecemealGoodwill.Name = "cboPiecemealGoodwill"
         Me.cboPiecemealGoodwill.OrderBy = Nothing
-        Me.cboPiecemealGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboPiecemealGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPiecemealGoodwill.ReturnValue = Nothing
         Me.cboPiecemealGoodwill.RowsPerPage = 0
         Me.cboPiecemealGoodwill.SetQuerry = Nothing
@@ -848,7 +848,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtGoodwillOnAcquisition
         '
-        Me.txtGoodwillOnAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtGoodwillOnAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtGoodwillOnAcquisition.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtGoodwillOnAcquisition.DecimalPoint = 0
         Me.txtGoodwillOnAcquisition.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -934,7 +934,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numRemainGainRecognised
         '
-        Me.numRemainGainRecognised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numRemainGainRecognised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numRemainGainRecognised.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainGainRecognised.DecimalPoint = 0
         Me.numRemainGainRecognised.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -971,7 +971,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboRemainRemeasureGainLoss.assemblyName = "ObreRix"
         Me.cboRemainRemeasureGainLoss.BackColor = System.Drawing.Color.Transparent
         Me.cboRemainRemeasureGainLoss.ConnectionString = Nothing
-        Me.cboRemainRemeasureGainLoss.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboRemainRemeasureGainLoss.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRemainRemeasureGainLoss.DecimalPoint = 0
         Me.cboRemainRemeasureGainLoss.IncludeField = Nothing
         Me.cboRemainRemeasureGainLoss.IncludeID = False
@@ -980,7 +980,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboRemainRemeasureGainLoss.MaxLength = Nothing
         Me.cboRemainRemeasureGainLoss.Name = "cboRemainRemeasureGainLoss"
         Me.cboRemainRemeasureGainLoss.OrderBy = Nothing
-        Me.cboRemainRemeasureGainLoss.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboRemainRemeasureGainLoss.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRemainRemeasureGainLoss.ReturnValue = Nothing
         Me.cboRemainRemeasureGainLoss.RowsPerPage = 0
         Me.cboRemainRemeasureGainLoss.SetQuerry = Nothing
@@ -991,7 +991,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numRemainTotalGainRemeasurementAmt
         '
-        Me.numRemainTotalGainRemeasurementAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numRemainTotalGainRemeasurementAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numRemainTotalGainRemeasurementAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainTotalGainRemeasurementAmt.DecimalPoint = 0
         Me.numRemainTotalGainRemeasurementAmt.Enabled = False
@@ -1006,7 +1006,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numRemainTotalCarryAmt
         '
-        Me.numRemainTotalCarryAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numRemainTotalCarryAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numRemainTotalCarryAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainTotalCarryAmt.DecimalPoint = 0
         Me.numRemainTotalCarryAmt.Enabled = False
@@ -1021,7 +1021,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numRemainPostAcqEquity
         '
-        Me.numRemainPostAcqEquity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numRemainPostAcqEquity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numRemainPostAcqEquity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainPostAcqEquity.DecimalPoint = 0
         Me.numRemainPostAcqEquity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1034,7 +1034,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numRemainGainRemeasurement
         '
-        Me.numRemainGainRemeasurement.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numRemainGainRemeasurement.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numRemainGainRemeasurement.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainGainRemeasurement.DecimalPoint = 0
         Me.numRemainGainRemeasurement.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1047,7 +1047,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numRemainImpairmentGoodwill
         '
-        Me.numRemainImpairmentGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numRemainImpairmentGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numRemainImpairmentGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainImpairmentGoodwill.DecimalPoint = 0
         Me.numRemainImpairmentGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1060,7 +1060,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numRemainPostAcqReserve
         '
-        Me.numRemainPostAcqReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numRemainPostAcqReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numRemainPostAcqReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainPostAcqReserve.DecimalPoint = 0
         Me.numRemainPostAcqReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1073,7 +1073,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numRemainCOI
         '
-        Me.numRemainCOI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numRemainCOI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numRemainCOI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainCOI.DecimalPoint = 0
         Me.numRemainCOI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1086,7 +1086,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numFairValueRemain
         '
-        Me.numFairValueRemain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numFairValueRemain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numFairValueRemain.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numFairValueRemain.DecimalPoint = 0
         Me.numFairValueRemain.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1186,7 +1186,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboInvestmentAssociates.assemblyName = "ObreRix"
         Me.cboInvestmentAssociates.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestmentAssociates.ConnectionString = Nothing
-        Me.cboInvestmentAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboInvestmentAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestmentAssociates.DecimalPoint = 0
         Me.cboInvestmentAssociates.IncludeField = Nothing
         Me.cboInvestmentAssociates.IncludeID = False
@@ -1195,7 +1195,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboInvestmentAssociates.MaxLength = Nothing
         Me.cboInvestmentAssociates.Name = "cboInvestmentAssociates"
         Me.cboInvestmentAssociates.OrderBy = Nothing
-        Me.cboInvestmentAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboInvestmentAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestmentAssociates.ReturnValue = Nothing
         Me.cboInvestmentAssociates.RowsPerPage = 0
         Me.cboInvestmentAssociates.SetQuerry = Nothing
@@ -1235,7 +1235,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboMI_PL.assemblyName = Nothing
         Me.cboMI_PL.BackColor = System.Drawing.Color.Transparent
         Me.cboMI_PL.ConnectionString = Nothing
-        Me.cboMI_PL.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboMI_PL.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMI_PL.DecimalPoint = 0
         Me.cboMI_PL.IncludeField = Nothing
         Me.cboMI_PL.IncludeID = False
@@ -1244,7 +1244,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboMI_PL.MaxLength = Nothing
         Me.cboMI_PL.Name = "cboMI_PL"
         Me.cboMI_PL.OrderBy = Nothing
-        Me.cboMI_PL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboMI_PL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMI_PL.ReturnValue = Nothing
         Me.cboMI_PL.RowsPerPage = 0
         Me.cboMI_PL.SetQuerry = Nothing
@@ -1273,7 +1273,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numOCIPercentage
         '
-        Me.numOCIPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numOCIPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numOCIPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCIPercentage.DecimalPoint = 13
         Me.numOCIPercentage.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1357,7 +1357,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numOCINCITotal
         '
-        Me.numOCINCITotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numOCINCITotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numOCINCITotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCINCITotal.DecimalPoint = 0
         Me.numOCINCITotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1371,7 +1371,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numOCITaxTotal
         '
-        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numOCITaxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCITaxTotal.DecimalPoint = 0
         Me.numOCITaxTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1385,7 +1385,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numOCIAmountTotal
         '
-        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numOCIAmountTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCIAmountTotal.DecimalPoint = 0
         Me.numOCIAmountTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1419,7 +1419,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numOtherGoodwillNCI
         '
-        Me.numOtherGoodwillNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numOtherGoodwillNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numOtherGoodwillNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwillNCI.DecimalPoint = 0
         Me.numOtherGoodwillNCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1433,7 +1433,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numReserveNCI
         '
-        Me.numReserveNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numReserveNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numReserveNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserveNCI.DecimalPoint = 0
         Me.numReserveNCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1447,7 +1447,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numWriteOffNCI
         '
-        Me.numWriteOffNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numWriteOffNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numWriteOffNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOffNCI.DecimalPoint = 0
         Me.numWriteOffNCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1471,7 +1471,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numOtherGoodwillTax
         '
-        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numOtherGoodwillTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwillTax.DecimalPoint = 0
         Me.numOtherGoodwillTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1484,7 +1484,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numReserveTax
         '
-        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numReserveTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserveTax.DecimalPoint = 0
         Me.numReserveTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1497,7 +1497,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numWriteOffTax
         '
-        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numWriteOffTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOffTax.DecimalPoint = 0
         Me.numWriteOffTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1535,7 +1535,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboOtherGoodwillOCISub.assemblyName = "ValsaNo"
         Me.cboOtherGoodwillOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwillOCISub.ConnectionString = Nothing
-        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwillOCISub.DecimalPoint = 0
         Me.cboOtherGoodwillOCISub.IncludeField = Nothing
         Me.cboOtherGoodwillOCISub.IncludeID = False
@@ -1544,7 +1544,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboOtherGoodwillOCISub.MaxLength = Nothing
         Me.cboOtherGoodwillOCISub.Name = "cboOtherGoodwillOCISub"
         Me.cboOtherGoodwillOCISub.OrderBy = Nothing
-        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwillOCISub.ReturnValue = Nothing
         Me.cboOtherGoodwillOCISub.RowsPerPage = 0
         Me.cboOtherGoodwillOCISub.SetQuerry = Nothing
@@ -1561,7 +1561,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboReserveOCISub.assemblyName = "ValsaNo"
         Me.cboReserveOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboReserveOCISub.ConnectionString = Nothing
-        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserveOCISub.DecimalPoint = 0
         Me.cboReserveOCISub.IncludeField = Nothing
         Me.cboReserveOCISub.IncludeID = False
@@ -1570,7 +1570,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboReserveOCISub.MaxLength = Nothing
         Me.cboReserveOCISub.Name = "cboReserveOCISub"
         Me.cboReserveOCISub.OrderBy = Nothing
-        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserveOCISub.ReturnValue = Nothing
         Me.cboReserveOCISub.RowsPerPage = 0
         Me.cboReserveOCISub.SetQuerry = Nothing
@@ -1587,7 +1587,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboWriteOffOCISub.assemblyName = "ValsaNo"
         Me.cboWriteOffOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboWriteOffOCISub.ConnectionString = Nothing
-        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboWriteOffOCISub.DecimalPoint = 0
         Me.cboWriteOffOCISub.IncludeField = Nothing
         Me.cboWriteOffOCISub.IncludeID = False
@@ -1596,7 +1596,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboWriteOffOCISub.MaxLength = Nothing
         Me.cboWriteOffOCISub.Name = "cboWriteOffOCISub"
         Me.cboWriteOffOCISub.OrderBy = Nothing
-        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboWriteOffOCISub.ReturnValue = Nothing
         Me.cboWriteOffOCISub.RowsPerPage = 0
         Me.cboWriteOffOCISub.SetQuerry = Nothing
@@ -1613,7 +1613,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboOtherGoodwill.assemblyName = "ObreRix"
         Me.cboOtherGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwill.ConnectionString = Nothing
-        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwill.DecimalPoint = 0
         Me.cboOtherGoodwill.IncludeField = Nothing
         Me.cboOtherGoodwill.IncludeID = False
@@ -1622,7 +1622,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboOtherGoodwill.MaxLength = Nothing
         Me.cboOtherGoodwill.Name = "cboOtherGoodwill"
         Me.cboOtherGoodwill.OrderBy = Nothing
-        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwill.ReturnValue = Nothing
         Me.cboOtherGoodwill.RowsPerPage = 0
         Me.cboOtherGoodwill.SetQuerry = Nothing
@@ -1633,7 +1633,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numOtherGoodwill
         '
-        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numOtherGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwill.DecimalPoint = 0
         Me.numOtherGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1646,7 +1646,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numReserve
         '
-        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserve.DecimalPoint = 0
         Me.numReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1659,7 +1659,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'numWriteOff
         '
-        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOff.DecimalPoint = 0
         Me.numWriteOff.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1678,7 +1678,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboReserve.assemblyName = "ObreRix"
         Me.cboReserve.BackColor = System.Drawing.Color.Transparent
         Me.cboReserve.ConnectionString = Nothing
-        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserve.DecimalPoint = 0
         Me.cboReserve.IncludeField = Nothing
         Me.cboReserve.IncludeID = False
@@ -1687,7 +1687,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboReserve.MaxLength = Nothing
         Me.cboReserve.Name = "cboReserve"
         Me.cboReserve.OrderBy = Nothing
-        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserve.ReturnValue = Nothing
         Me.cboReserve.RowsPerPage = 0
         Me.cboReserve.SetQuerry = Nothing
@@ -1713,7 +1713,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboWriteOff.assemblyName = "ObreRix"
         Me.cboWriteOff.BackColor = System.Drawing.Color.Transparent
         Me.cboWriteOff.ConnectionString = Nothing
-        Me.cboWriteOff.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboWriteOff.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboWriteOff.DecimalPoint = 0
         Me.cboWriteOff.IncludeField = Nothing
         Me.cboWriteOff.IncludeID = False
@@ -1722,7 +1722,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboWriteOff.MaxLength = Nothing
         Me.cboWriteOff.Name = "cboWriteOff"
         Me.cboWriteOff.OrderBy = Nothing
-        Me.cboWriteOff.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboWriteOff.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboWriteOff.ReturnValue = Nothing
         Me.cboWriteOff.RowsPerPage = 0
         Me.cboWriteOff.SetQuerry = Nothing
@@ -1751,7 +1751,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtOCIAggregateCode
         '
-        Me.txtOCIAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtOCIAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtOCIAggregateCode.Location = New System.Drawing.Point(534, 6)
         Me.txtOCIAggregateCode.MaxLength = 100
         Me.txtOCIAggregateCode.Name = "txtOCIAggregateCode"
@@ -1797,7 +1797,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtPAcquisition
         '
-        Me.txtPAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtPAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtPAcquisition.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPAcquisition.DecimalPoint = 0
         Me.txtPAcquisition.Enabled = False
@@ -1855,7 +1855,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtRemainRsltGainRemeasurement
         '
-        Me.txtRemainRsltGainRemeasurement.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtRemainRsltGainRemeasurement.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtRemainRsltGainRemeasurement.BackColor = System.Drawing.Color.White
         Me.txtRemainRsltGainRemeasurement.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtRemainRsltGainRemeasurement.DecimalPoint = 0
@@ -1882,7 +1882,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtOCIItem
         '
-        Me.txtOCIItem.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtOCIItem.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtOCIItem.BackColor = System.Drawing.Color.White
         Me.txtOCIItem.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtOCIItem.DecimalPoint = 0
@@ -1899,7 +1899,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtPostAcqReserveEquity
         '
-        Me.txtPostAcqReserveEquity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtPostAcqReserveEquity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtPostAcqReserveEquity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPostAcqReserveEquity.DecimalPoint = 0
         Me.txtPostAcqReserveEquity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1913,7 +1913,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtRemeasurement
         '
-        Me.txtRemeasurement.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtRemeasurement.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtRemeasurement.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtRemeasurement.DecimalPoint = 0
         Me.txtRemeasurement.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1969,7 +1969,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtAcquisition
         '
-        Me.txtAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtAcquisition.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAcquisition.DecimalPoint = 0
         Me.txtAcquisition.Enabled = False
@@ -2035,7 +2035,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtDisposalGroup
         '
-        Me.txtDisposalGroup.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtDisposalGroup.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtDisposalGroup.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDisposalGroup.DecimalPoint = 0
         Me.txtDisposalGroup.Enabled = False
@@ -2050,7 +2050,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtAmortised
         '
-        Me.txtAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtAmortised.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAmortised.DecimalPoint = 0
         Me.txtAmortised.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2064,7 +2064,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtDisposalCompany
         '
-        Me.txtDisposalCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtDisposalCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtDisposalCompany.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDisposalCompany.DecimalPoint = 0
         Me.txtDisposalCompany.Enabled = False
@@ -2079,7 +2079,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtCostofInvestment
         '
-        Me.txtCostofInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtCostofInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtCostofInvestment.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCostofInvestment.DecimalPoint = 0
         Me.txtCostofInvestment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2093,7 +2093,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtDisposalProceed
         '
-        Me.txtDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDisposalProceed.DecimalPoint = 0
         Me.txtDisposalProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2139,7 +2139,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtPiecemealAmortised
         '
-        Me.txtPiecemealAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.txtPiecemealAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtPiecemealAmortised.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPiecemealAmortised.DecimalPoint = 0
         Me.txtPiecemealAmortised.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2152,7 +2152,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtPiecemealDisposalGroup
         '
-        Me.txtPiecemealDisposalGroup.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtPiecemealDisposalGroup.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPiecemealDisposalGroup.Enabled = False
         Me.txtPiecemealDisposalGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPiecemealDisposalGroup.Location = New System.Drawing.Point(593, 31)
@@ -2194,7 +2194,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtPiecemealAcquisition
         '
-        Me.txtPiecemealAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtPiecemealAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtPiecemealAcquisition.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPiecemealAcquisition.DecimalPoint = 0
         Me.txtPiecemealAcquisition.Enabled = False
@@ -2239,7 +2239,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtPiecemealDisposalCompany
         '
-        Me.txtPiecemealDisposalCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtPiecemealDisposalCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtPiecemealDisposalCompany.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPiecemealDisposalCompany.DecimalPoint = 0
         Me.txtPiecemealDisposalCompany.Enabled = False
@@ -2254,7 +2254,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtPiecemealCostofInvestment
         '
-        Me.txtPiecemealCostofInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtPiecemealCostofInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtPiecemealCostofInvestment.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPiecemealCostofInvestment.DecimalPoint = 0
         Me.txtPiecemealCostofInvestment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2268,7 +2268,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtPiecemealDisposalProceed
         '
-        Me.txtPiecemealDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtPiecemealDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtPiecemealDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPiecemealDisposalProceed.DecimalPoint = 0
         Me.txtPiecemealDisposalProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2296,7 +2296,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtEquityResultRemeasureGainLoss
         '
-        Me.txtEquityResultRemeasureGainLoss.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtEquityResultRemeasureGainLoss.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEquityResultRemeasureGainLoss.Enabled = False
         Me.txtEquityResultRemeasureGainLoss.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtEquityResultRemeasureGainLoss.Location = New System.Drawing.Point(593, 31)
@@ -2318,7 +2318,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtEquityResultGoodwill
         '
-        Me.txtEquityResultGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtEquityResultGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEquityResultGoodwill.Enabled = False
         Me.txtEquityResultGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtEquityResultGoodwill.Location = New System.Drawing.Point(593, 4)
@@ -2330,7 +2330,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtAcceretion
         '
-        Me.txtAcceretion.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtAcceretion.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAcceretion.Enabled = False
         Me.txtAcceretion.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAcceretion.Location = New System.Drawing.Point(593, 58)
@@ -2408,7 +2408,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtREworkingsTotal
         '
-        Me.txtREworkingsTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtREworkingsTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtREworkingsTotal.BackColor = System.Drawing.Color.White
         Me.txtREworkingsTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtREworkingsTotal.DecimalPoint = 0
@@ -2425,7 +2425,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtREWorkingrecyclingOCIitems
         '
-        Me.txtREWorkingrecyclingOCIitems.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtREWorkingrecyclingOCIitems.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtREWorkingrecyclingOCIitems.BackColor = System.Drawing.Color.White
         Me.txtREWorkingrecyclingOCIitems.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtREWorkingrecyclingOCIitems.DecimalPoint = 0
@@ -2473,7 +2473,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtREWorkingPostAcqPriorSubsi
         '
-        Me.txtREWorkingPostAcqPriorSubsi.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtREWorkingPostAcqPriorSubsi.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtREWorkingPostAcqPriorSubsi.BackColor = System.Drawing.Color.White
         Me.txtREWorkingPostAcqPriorSubsi.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtREWorkingPostAcqPriorSubsi.DecimalPoint = 0
@@ -2531,7 +2531,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtREWorkingPostAcqPriorSubsiRemainShares
         '
-        Me.txtREWorkingPostAcqPriorSubsiRemainShares.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtREWorkingPostAcqPriorSubsiRemainShares.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtREWorkingPostAcqPriorSubsiRemainShares.BackColor = System.Drawing.Color.White
         Me.txtREWorkingPostAcqPriorSubsiRemainShares.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtREWorkingPostAcqPriorSubsiRemainShares.DecimalPoint = 0
@@ -2548,7 +2548,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtREWorkingCurPL
         '
-        Me.txtREWorkingCurPL.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtREWorkingCurPL.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtREWorkingCurPL.BackColor = System.Drawing.Color.White
         Me.txtREWorkingCurPL.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtREWorkingCurPL.DecimalPoint = 0
@@ -2565,7 +2565,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtREWorkingsPostAcqRemainShares
         '
-        Me.txtREWorkingsPostAcqRemainShares.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtREWorkingsPostAcqRemainShares.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtREWorkingsPostAcqRemainShares.BackColor = System.Drawing.Color.White
         Me.txtREWorkingsPostAcqRemainShares.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtREWorkingsPostAcqRemainShares.DecimalPoint = 0
@@ -2582,7 +2582,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtREWorkingsPostAcq
         '
-        Me.txtREWorkingsPostAcq.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtREWorkingsPostAcq.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtREWorkingsPostAcq.BackColor = System.Drawing.Color.White
         Me.txtREWorkingsPostAcq.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtREWorkingsPostAcq.DecimalPoint = 0
@@ -2599,7 +2599,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Location = New System.Drawing.Point(487, 71)
         Me.txtRemarks.Multiline = True
         Me.txtRemarks.Name = "txtRemarks"
@@ -2623,7 +2623,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboPerentageShareHolding.assemblyName = "ObreRix"
         Me.cboPerentageShareHolding.BackColor = System.Drawing.Color.Transparent
         Me.cboPerentageShareHolding.ConnectionString = Nothing
-        Me.cboPerentageShareHolding.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboPerentageShareHolding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPerentageShareHolding.DecimalPoint = 0
         Me.cboPerentageShareHolding.IncludeField = Nothing
         Me.cboPerentageShareHolding.IncludeID = False
@@ -2632,7 +2632,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboPerentageShareHolding.MaxLength = Nothing
         Me.cboPerentageShareHolding.Name = "cboPerentageShareHolding"
         Me.cboPerentageShareHolding.OrderBy = Nothing
-        Me.cboPerentageShareHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboPerentageShareHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPerentageShareHolding.ReturnValue = Nothing
         Me.cboPerentageShareHolding.RowsPerPage = 0
         Me.cboPerentageShareHolding.SetQuerry = Nothing
@@ -2665,7 +2665,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(487, 124)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -2680,7 +2680,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboOriPerentageShareHolding.assemblyName = "ObreRix"
         Me.cboOriPerentageShareHolding.BackColor = System.Drawing.Color.Transparent
         Me.cboOriPerentageShareHolding.ConnectionString = Nothing
-        Me.cboOriPerentageShareHolding.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboOriPerentageShareHolding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOriPerentageShareHolding.DecimalPoint = 0
         Me.cboOriPerentageShareHolding.IncludeField = Nothing
         Me.cboOriPerentageShareHolding.IncludeID = False
@@ -2689,7 +2689,7 @@ Partial Class Trx_GoodwillScheduleGainLoss
         Me.cboOriPerentageShareHolding.MaxLength = Nothing
         Me.cboOriPerentageShareHolding.Name = "cboOriPerentageShareHolding"
         Me.cboOriPerentageShareHolding.OrderBy = Nothing
-        Me.cboOriPerentageShareHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboOriPerentageShareHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOriPerentageShareHolding.ReturnValue = Nothing
         Me.cboOriPerentageShareHolding.RowsPerPage = 0
         Me.cboOriPerentageShareHolding.SetQuerry = Nothing

@@ -1,6 +1,6 @@
 <Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class Trx_GoodwillScheduleGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Private components As System.ComponentModel.IContainer
     Friend WithEvents lblREWorkingrecyclingOCIitems As System.Windows.Forms.Label

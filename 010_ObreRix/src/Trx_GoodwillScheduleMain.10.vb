@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports FMergeBusiness
 Partial Public Class Trx_GoodwillScheduleMain
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Data Deceleration"
 #End Region

@@ -4,7 +4,7 @@ Imports FMergeBusiness
 Imports DrateTix
 
 Partial Public Class Trx_GoodwillScheduleMain
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     ''' <summary>
     ''' Checks run in a fixed order: user rights, then the header fields, detail fields, exchange

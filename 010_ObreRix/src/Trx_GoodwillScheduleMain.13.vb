@@ -9,7 +9,7 @@ Imports FMergeWizard
 
 #End Region
 Partial Public Class Trx_GoodwillScheduleMain
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
 
 #Region "Methods"

@@ -4,7 +4,7 @@ Imports FMergeBusiness
 Imports FMergeSecurity
 
 Partial Public Class Trx_GoodwillScheduleMain
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Private Sub chkEnable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkEnable.CheckedChanged
         ' The handler acts only for the piecemeal acquisition goodwill type. For any other type,

@@ -1,5 +1,5 @@
 Partial Class Trx_GoodwillScheduleMain
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents Label4 As System.Windows.Forms.Label

@@ -1,5 +1,5 @@
 Partial Class Trx_GoodwillScheduleMain
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents lblTB2AvrRate As System.Windows.Forms.Label
     Friend WithEvents numTB2AvrRate As DrateTix.FMerge_NumberBox

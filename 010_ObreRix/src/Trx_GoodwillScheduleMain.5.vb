@@ -3,7 +3,7 @@ Imports System.Security.Principal
 Imports System.Type
 
 Partial Public Class Trx_GoodwillScheduleMain
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     ''' <summary>
     ''' Choosing an entity reloads both percentage lookups and locks every grid until a shareholding

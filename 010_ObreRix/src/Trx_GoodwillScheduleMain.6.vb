@@ -7,7 +7,7 @@ Imports DrateTix
 Imports FMergeBusiness
 
 Partial Public Class Trx_GoodwillScheduleMain
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "refresh"
 

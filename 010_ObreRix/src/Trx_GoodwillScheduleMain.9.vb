@@ -1,5 +1,5 @@
 Partial Class Trx_GoodwillScheduleMain
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "'Result 5 : Disposal : Shares - not complete disposal - Deconsolidate : OCI Reclass "
 

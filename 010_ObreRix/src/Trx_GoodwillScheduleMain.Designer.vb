@@ -1,5 +1,5 @@
 Partial Class Trx_GoodwillScheduleMain
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -352,7 +352,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboType.assemblyName = "ObreRix"
         Me.cboType.BackColor = System.Drawing.Color.Transparent
         Me.cboType.ConnectionString = Nothing
-        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboType.DecimalPoint = 0
         Me.cboType.IncludeField = Nothing
         Me.cboType.IncludeID = False
@@ -361,7 +361,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboType.MaxLength = Nothing
         Me.cboType.Name = "cboType"
         Me.cboType.OrderBy = Nothing
-        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboType.ReturnValue = Nothing
         Me.cboType.RowsPerPage = 0
         Me.cboType.SetQuerry = Nothing
@@ -416,7 +416,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -425,7 +425,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -485,7 +485,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numTB1TotalCredit
         '
-        Me.numTB1TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numTB1TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB1TotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB1TotalCredit.DecimalPoint = 7
         Me.numTB1TotalCredit.Enabled = False
@@ -508,7 +508,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numTB1TotalDebit
         '
-        Me.numTB1TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numTB1TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB1TotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB1TotalDebit.DecimalPoint = 7
         Me.numTB1TotalDebit.Enabled = False
@@ -531,7 +531,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numTB1AvrRate
         '
-        Me.numTB1AvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numTB1AvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB1AvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB1AvrRate.DecimalPoint = 13
         Me.numTB1AvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -553,7 +553,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numTB1ClosingRate
         '
-        Me.numTB1ClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numTB1ClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB1ClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB1ClosingRate.DecimalPoint = 13
         Me.numTB1ClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -598,7 +598,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numTB2TotalCredit
         '
-        Me.numTB2TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numTB2TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB2TotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB2TotalCredit.DecimalPoint = 7
         Me.numTB2TotalCredit.Enabled = False
@@ -621,7 +621,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numTB2TotalDebit
         '
-        Me.numTB2TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numTB2TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB2TotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB2TotalDebit.DecimalPoint = 7
         Me.numTB2TotalDebit.Enabled = False
@@ -644,7 +644,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numTB2AvrRate
         '
-        Me.numTB2AvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numTB2AvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB2AvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB2AvrRate.DecimalPoint = 13
         Me.numTB2AvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -666,7 +666,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numTB2ClosingRate
         '
-        Me.numTB2ClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numTB2ClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB2ClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB2ClosingRate.DecimalPoint = 13
         Me.numTB2ClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -710,7 +710,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numTB3TotalCredit
         '
-        Me.numTB3TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numTB3TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB3TotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB3TotalCredit.DecimalPoint = 7
         Me.numTB3TotalCredit.Enabled = False
@@ -733,7 +733,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numTB3TotalDebit
         '
-        Me.numTB3TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numTB3TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB3TotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB3TotalDebit.DecimalPoint = 7
         Me.numTB3TotalDebit.Enabled = False
@@ -756,7 +756,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numTB3AvrRate
         '
-        Me.numTB3AvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numTB3AvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB3AvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB3AvrRate.DecimalPoint = 13
         Me.numTB3AvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -778,7 +778,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numTB3ClosingRate
         '
-        Me.numTB3ClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numTB3ClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numTB3ClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB3ClosingRate.DecimalPoint = 13
         Me.numTB3ClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -855,7 +855,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numBalance
         '
-        Me.numBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numBalance.DecimalPoint = 7
         Me.numBalance.Enabled = False
@@ -870,7 +870,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numShareDisposal
         '
-        Me.numShareDisposal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numShareDisposal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numShareDisposal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareDisposal.DecimalPoint = 0
         Me.numShareDisposal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -883,7 +883,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numSharePurchase
         '
-        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharePurchase.DecimalPoint = 0
         Me.numSharePurchase.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -941,7 +941,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtInvAss
         '
-        Me.txtInvAss.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtInvAss.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtInvAss.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtInvAss.DecimalPoint = 2
         Me.txtInvAss.Enabled = False
@@ -961,7 +961,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboInvAss.assemblyName = "ObreRix"
         Me.cboInvAss.BackColor = System.Drawing.Color.Transparent
         Me.cboInvAss.ConnectionString = Nothing
-        Me.cboInvAss.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboInvAss.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvAss.DecimalPoint = 0
         Me.cboInvAss.IncludeField = Nothing
         Me.cboInvAss.IncludeID = False
@@ -970,7 +970,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboInvAss.MaxLength = Nothing
         Me.cboInvAss.Name = "cboInvAss"
         Me.cboInvAss.OrderBy = Nothing
-        Me.cboInvAss.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboInvAss.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvAss.ReturnValue = Nothing
         Me.cboInvAss.RowsPerPage = 0
         Me.cboInvAss.SetQuerry = Nothing
@@ -992,7 +992,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numPMDispGoodwillImpairmentAmt
         '
-        Me.numPMDispGoodwillImpairmentAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numPMDispGoodwillImpairmentAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numPMDispGoodwillImpairmentAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numPMDispGoodwillImpairmentAmt.DecimalPoint = 7
         Me.numPMDispGoodwillImpairmentAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1020,7 +1020,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboPMDispGoodwill.assemblyName = "ObreRix"
         Me.cboPMDispGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboPMDispGoodwill.ConnectionString = Nothing
-        Me.cboPMDispGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboPMDispGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPMDispGoodwill.DecimalPoint = 0
         Me.cboPMDispGoodwill.IncludeField = Nothing
         Me.cboPMDispGoodwill.IncludeID = False
@@ -1029,7 +1029,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboPMDispGoodwill.MaxLength = Nothing
         Me.cboPMDispGoodwill.Name = "cboPMDispGoodwill"
         Me.cboPMDispGoodwill.OrderBy = Nothing
-        Me.cboPMDispGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboPMDispGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPMDispGoodwill.ReturnValue = Nothing
         Me.cboPMDispGoodwill.RowsPerPage = 0
         Me.cboPMDispGoodwill.SetQuerry = Nothing
@@ -1074,7 +1074,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboMIArising.assemblyName = "ObreRix"
         Me.cboMIArising.BackColor = System.Drawing.Color.Transparent
         Me.cboMIArising.ConnectionString = Nothing
-        Me.cboMIArising.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboMIArising.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMIArising.DecimalPoint = 0
         Me.cboMIArising.IncludeField = Nothing
         Me.cboMIArising.IncludeID = False
@@ -1083,7 +1083,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboMIArising.MaxLength = Nothing
         Me.cboMIArising.Name = "cboMIArising"
         Me.cboMIArising.OrderBy = Nothing
-        Me.cboMIArising.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboMIArising.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMIArising.ReturnValue = Nothing
         Me.cboMIArising.RowsPerPage = 0
         Me.cboMIArising.SetQuerry = Nothing
@@ -1113,7 +1113,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtPieAcqNetAmount
         '
-        Me.txtPieAcqNetAmount.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtPieAcqNetAmount.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtPieAcqNetAmount.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPieAcqNetAmount.DecimalPoint = 2
         Me.txtPieAcqNetAmount.Enabled = False
@@ -1157,7 +1157,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtGoodwillArising
         '
-        Me.txtGoodwillArising.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtGoodwillArising.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtGoodwillArising.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtGoodwillArising.DecimalPoint = 2
         Me.txtGoodwillArising.Enabled = False
@@ -1222,7 +1222,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtMIMeasuredFairValue
         '
-        Me.txtMIMeasuredFairValue.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtMIMeasuredFairValue.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtMIMeasuredFairValue.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMIMeasuredFairValue.DecimalPoint = 2
         Me.txtMIMeasuredFairValue.Enabled = False
@@ -1242,7 +1242,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboMIMeasureFairValue.assemblyName = "ObreRix"
         Me.cboMIMeasureFairValue.BackColor = System.Drawing.Color.Transparent
         Me.cboMIMeasureFairValue.ConnectionString = Nothing
-        Me.cboMIMeasureFairValue.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboMIMeasureFairValue.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMIMeasureFairValue.DecimalPoint = 0
         Me.cboMIMeasureFairValue.IncludeField = Nothing
         Me.cboMIMeasureFairValue.IncludeID = False
@@ -1251,7 +1251,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboMIMeasureFairValue.MaxLength = Nothing
         Me.cboMIMeasureFairValue.Name = "cboMIMeasureFairValue"
         Me.cboMIMeasureFairValue.OrderBy = Nothing
-        Me.cboMIMeasureFairValue.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboMIMeasureFairValue.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMIMeasureFairValue.ReturnValue = Nothing
         Me.cboMIMeasureFairValue.RowsPerPage = 0
         Me.cboMIMeasureFairValue.SetQuerry = Nothing
@@ -1262,7 +1262,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtControllingStakePremium
         '
-        Me.txtControllingStakePremium.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.txtControllingStakePremium.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtControllingStakePremium.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtControllingStakePremium.DecimalPoint = 7
         Me.txtControllingStakePremium.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1295,7 +1295,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtEx
         '
-        Me.txtEx.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtEx.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtEx.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtEx.DecimalPoint = 2
         Me.txtEx.Enabled = False
@@ -1315,7 +1315,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboEx.assemblyName = "ObreRix"
         Me.cboEx.BackColor = System.Drawing.Color.Transparent
         Me.cboEx.ConnectionString = Nothing
-        Me.cboEx.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboEx.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEx.DecimalPoint = 0
         Me.cboEx.IncludeField = Nothing
         Me.cboEx.IncludeID = False
@@ -1324,7 +1324,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboEx.MaxLength = Nothing
         Me.cboEx.Name = "cboEx"
         Me.cboEx.OrderBy = Nothing
-        Me.cboEx.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboEx.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEx.ReturnValue = Nothing
         Me.cboEx.RowsPerPage = 0
         Me.cboEx.SetQuerry = Nothing
@@ -1364,7 +1364,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtGoodwill
         '
-        Me.txtGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtGoodwill.DecimalPoint = 2
         Me.txtGoodwill.Enabled = False
@@ -1384,7 +1384,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboGoodwill.assemblyName = "ObreRix"
         Me.cboGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboGoodwill.ConnectionString = Nothing
-        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGoodwill.DecimalPoint = 0
         Me.cboGoodwill.IncludeField = Nothing
         Me.cboGoodwill.IncludeID = False
@@ -1393,7 +1393,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboGoodwill.MaxLength = Nothing
         Me.cboGoodwill.Name = "cboGoodwill"
         Me.cboGoodwill.OrderBy = Nothing
-        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGoodwill.ReturnValue = Nothing
         Me.cboGoodwill.RowsPerPage = 0
         Me.cboGoodwill.SetQuerry = Nothing
@@ -1424,7 +1424,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtMI
         '
-        Me.txtMI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtMI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtMI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMI.DecimalPoint = 2
         Me.txtMI.Enabled = False
@@ -1444,7 +1444,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboMI.assemblyName = "ObreRix"
         Me.cboMI.BackColor = System.Drawing.Color.Transparent
         Me.cboMI.ConnectionString = Nothing
-        Me.cboMI.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboMI.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMI.DecimalPoint = 0
         Me.cboMI.IncludeField = Nothing
         Me.cboMI.IncludeID = False
@@ -1453,7 +1453,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboMI.MaxLength = Nothing
         Me.cboMI.Name = "cboMI"
         Me.cboMI.OrderBy = Nothing
-        Me.cboMI.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboMI.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMI.ReturnValue = Nothing
         Me.cboMI.RowsPerPage = 0
         Me.cboMI.SetQuerry = Nothing
@@ -1488,7 +1488,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtLocalInvestment
         '
-        Me.txtLocalInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtLocalInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtLocalInvestment.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtLocalInvestment.DecimalPoint = 2
         Me.txtLocalInvestment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1501,7 +1501,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtInvestment
         '
-        Me.txtInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtInvestment.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtInvestment.DecimalPoint = 2
         Me.txtInvestment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1515,7 +1515,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numCostRate
         '
-        Me.numCostRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numCostRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numCostRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCostRate.DecimalPoint = 2
         Me.numCostRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1628,7 +1628,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtMIEx
         '
-        Me.txtMIEx.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtMIEx.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtMIEx.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMIEx.DecimalPoint = 2
         Me.txtMIEx.Enabled = False
@@ -1648,7 +1648,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboMIEx.assemblyName = "ObreRix"
         Me.cboMIEx.BackColor = System.Drawing.Color.Transparent
         Me.cboMIEx.ConnectionString = Nothing
-        Me.cboMIEx.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboMIEx.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMIEx.DecimalPoint = 0
         Me.cboMIEx.IncludeField = Nothing
         Me.cboMIEx.IncludeID = False
@@ -1657,7 +1657,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboMIEx.MaxLength = Nothing
         Me.cboMIEx.Name = "cboMIEx"
         Me.cboMIEx.OrderBy = Nothing
-        Me.cboMIEx.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboMIEx.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMIEx.ReturnValue = Nothing
         Me.cboMIEx.RowsPerPage = 0
         Me.cboMIEx.SetQuerry = Nothing
@@ -1767,7 +1767,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboGainRossAssociates.assemblyName = "ObreRix"
         Me.cboGainRossAssociates.BackColor = System.Drawing.Color.Transparent
         Me.cboGainRossAssociates.ConnectionString = Nothing
-        Me.cboGainRossAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboGainRossAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGainRossAssociates.DecimalPoint = 0
         Me.cboGainRossAssociates.IncludeField = Nothing
         Me.cboGainRossAssociates.IncludeID = False
@@ -1776,7 +1776,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboGainRossAssociates.MaxLength = Nothing
         Me.cboGainRossAssociates.Name = "cboGainRossAssociates"
         Me.cboGainRossAssociates.OrderBy = Nothing
-        Me.cboGainRossAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboGainRossAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGainRossAssociates.ReturnValue = Nothing
         Me.cboGainRossAssociates.RowsPerPage = 0
         Me.cboGainRossAssociates.SetQuerry = Nothing
@@ -1806,7 +1806,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboInvestmentAssociatesJVEquity.assemblyName = "ObreRix"
         Me.cboInvestmentAssociatesJVEquity.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestmentAssociatesJVEquity.ConnectionString = Nothing
-        Me.cboInvestmentAssociatesJVEquity.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboInvestmentAssociatesJVEquity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestmentAssociatesJVEquity.DecimalPoint = 0
         Me.cboInvestmentAssociatesJVEquity.Enabled = False
         Me.cboInvestmentAssociatesJVEquity.IncludeField = Nothing
@@ -1816,7 +1816,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboInvestmentAssociatesJVEquity.MaxLength = Nothing
         Me.cboInvestmentAssociatesJVEquity.Name = "cboInvestmentAssociatesJVEquity"
         Me.cboInvestmentAssociatesJVEquity.OrderBy = Nothing
-        Me.cboInvestmentAssociatesJVEquity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboInvestmentAssociatesJVEquity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestmentAssociatesJVEquity.ReturnValue = Nothing
         Me.cboInvestmentAssociatesJVEquity.RowsPerPage = 0
         Me.cboInvestmentAssociatesJVEquity.SetQuerry = Nothing
@@ -1848,7 +1848,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtPAcquisition
         '
-        Me.txtPAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtPAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtPAcquisition.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPAcquisition.DecimalPoint = 0
         Me.txtPAcquisition.Enabled = False
@@ -1930,7 +1930,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numOCIPercentage
         '
-        Me.numOCIPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Any
+        Me.numOCIPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numOCIPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCIPercentage.DecimalPoint = 13
         Me.numOCIPercentage.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1968,7 +1968,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboMI_PL.assemblyName = Nothing
         Me.cboMI_PL.BackColor = System.Drawing.Color.Transparent
         Me.cboMI_PL.ConnectionString = Nothing
-        Me.cboMI_PL.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboMI_PL.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMI_PL.DecimalPoint = 0
         Me.cboMI_PL.IncludeField = Nothing
         Me.cboMI_PL.IncludeID = False
@@ -1977,7 +1977,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboMI_PL.MaxLength = Nothing
         Me.cboMI_PL.Name = "cboMI_PL"
         Me.cboMI_PL.OrderBy = Nothing
-        Me.cboMI_PL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboMI_PL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMI_PL.ReturnValue = Nothing
         Me.cboMI_PL.RowsPerPage = 0
         Me.cboMI_PL.SetQuerry = Nothing
@@ -2046,7 +2046,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numOCINCITotal
         '
-        Me.numOCINCITotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numOCINCITotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numOCINCITotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCINCITotal.DecimalPoint = 0
         Me.numOCINCITotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2060,7 +2060,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numWriteOffNCI
         '
-        Me.numWriteOffNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numWriteOffNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numWriteOffNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOffNCI.DecimalPoint = 0
         Me.numWriteOffNCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2074,7 +2074,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numReserveNCI
         '
-        Me.numReserveNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numReserveNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numReserveNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserveNCI.DecimalPoint = 0
         Me.numReserveNCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2088,7 +2088,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numOtherGoodwillNCI
         '
-        Me.numOtherGoodwillNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numOtherGoodwillNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numOtherGoodwillNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwillNCI.DecimalPoint = 0
         Me.numOtherGoodwillNCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2102,7 +2102,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numOCITaxTotal
         '
-        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numOCITaxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCITaxTotal.DecimalPoint = 0
         Me.numOCITaxTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2116,7 +2116,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numOCIAmountTotal
         '
-        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numOCIAmountTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCIAmountTotal.DecimalPoint = 0
         Me.numOCIAmountTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2150,7 +2150,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numOtherGoodwillTax
         '
-        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numOtherGoodwillTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwillTax.DecimalPoint = 0
         Me.numOtherGoodwillTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2163,7 +2163,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numReserveTax
         '
-        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numReserveTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserveTax.DecimalPoint = 0
         Me.numReserveTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2176,7 +2176,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numWriteOffTax
         '
-        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numWriteOffTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOffTax.DecimalPoint = 0
         Me.numWriteOffTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2214,7 +2214,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboOtherGoodwillOCISub.assemblyName = "ValsaNo"
         Me.cboOtherGoodwillOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwillOCISub.ConnectionString = Nothing
-        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwillOCISub.DecimalPoint = 0
         Me.cboOtherGoodwillOCISub.IncludeField = Nothing
         Me.cboOtherGoodwillOCISub.IncludeID = False
@@ -2223,7 +2223,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboOtherGoodwillOCISub.MaxLength = Nothing
         Me.cboOtherGoodwillOCISub.Name = "cboOtherGoodwillOCISub"
         Me.cboOtherGoodwillOCISub.OrderBy = Nothing
-        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwillOCISub.ReturnValue = Nothing
         Me.cboOtherGoodwillOCISub.RowsPerPage = 0
         Me.cboOtherGoodwillOCISub.SetQuerry = Nothing
@@ -2240,7 +2240,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboReserveOCISub.assemblyName = "ValsaNo"
         Me.cboReserveOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboReserveOCISub.ConnectionString = Nothing
-        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserveOCISub.DecimalPoint = 0
         Me.cboReserveOCISub.IncludeField = Nothing
         Me.cboReserveOCISub.IncludeID = False
@@ -2249,7 +2249,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboReserveOCISub.MaxLength = Nothing
         Me.cboReserveOCISub.Name = "cboReserveOCISub"
         Me.cboReserveOCISub.OrderBy = Nothing
-        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserveOCISub.ReturnValue = Nothing
         Me.cboReserveOCISub.RowsPerPage = 0
         Me.cboReserveOCISub.SetQuerry = Nothing
@@ -2266,7 +2266,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboWriteOffOCISub.assemblyName = "ValsaNo"
         Me.cboWriteOffOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboWriteOffOCISub.ConnectionString = Nothing
-        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboWriteOffOCISub.DecimalPoint = 0
         Me.cboWriteOffOCISub.IncludeField = Nothing
         Me.cboWriteOffOCISub.IncludeID = False
@@ -2275,7 +2275,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboWriteOffOCISub.MaxLength = Nothing
         Me.cboWriteOffOCISub.Name = "cboWriteOffOCISub"
         Me.cboWriteOffOCISub.OrderBy = Nothing
-        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboWriteOffOCISub.ReturnValue = Nothing
         Me.cboWriteOffOCISub.RowsPerPage = 0
         Me.cboWriteOffOCISub.SetQuerry = Nothing
@@ -2292,7 +2292,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboOtherGoodwill.assemblyName = "ObreRix"
         Me.cboOtherGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwill.ConnectionString = Nothing
-        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwill.DecimalPoint = 0
         Me.cboOtherGoodwill.IncludeField = Nothing
         Me.cboOtherGoodwill.IncludeID = False
@@ -2301,7 +2301,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboOtherGoodwill.MaxLength = Nothing
         Me.cboOtherGoodwill.Name = "cboOtherGoodwill"
         Me.cboOtherGoodwill.OrderBy = Nothing
-        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwill.ReturnValue = Nothing
         Me.cboOtherGoodwill.RowsPerPage = 0
         Me.cboOtherGoodwill.SetQuerry = Nothing
@@ -2312,7 +2312,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numOtherGoodwill
         '
-        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numOtherGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwill.DecimalPoint = 0
         Me.numOtherGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2325,7 +2325,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numReserve
         '
-        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserve.DecimalPoint = 0
         Me.numReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2338,7 +2338,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'numWriteOff
         '
-        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOff.DecimalPoint = 0
         Me.numWriteOff.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2357,7 +2357,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboReserve.assemblyName = "ObreRix"
         Me.cboReserve.BackColor = System.Drawing.Color.Transparent
         Me.cboReserve.ConnectionString = Nothing
-        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserve.DecimalPoint = 0
         Me.cboReserve.IncludeField = Nothing
         Me.cboReserve.IncludeID = False
@@ -2366,7 +2366,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboReserve.MaxLength = Nothing
         Me.cboReserve.Name = "cboReserve"
         Me.cboReserve.OrderBy = Nothing
-        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserve.ReturnValue = Nothing
         Me.cboReserve.RowsPerPage = 0
         Me.cboReserve.SetQuerry = Nothing
@@ -2392,7 +2392,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboWriteOff.assemblyName = "ObreRix"
         Me.cboWriteOff.BackColor = System.Drawing.Color.Transparent
         Me.cboWriteOff.ConnectionString = Nothing
-        Me.cboWriteOff.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboWriteOff.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboWriteOff.DecimalPoint = 0
         Me.cboWriteOff.IncludeField = Nothing
         Me.cboWriteOff.IncludeID = False
@@ -2401,7 +2401,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboWriteOff.MaxLength = Nothing
         Me.cboWriteOff.Name = "cboWriteOff"
         Me.cboWriteOff.OrderBy = Nothing
-        Me.cboWriteOff.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboWriteOff.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboWriteOff.ReturnValue = Nothing
         Me.cboWriteOff.RowsPerPage = 0
         Me.cboWriteOff.SetQuerry = Nothing
@@ -2430,7 +2430,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtOCIAggregateCode
         '
-        Me.txtOCIAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtOCIAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtOCIAggregateCode.Location = New System.Drawing.Point(534, 6)
         Me.txtOCIAggregateCode.MaxLength = 100
         Me.txtOCIAggregateCode.Name = "txtOCIAggregateCode"
@@ -2471,7 +2471,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtResultOCI
         '
-        Me.txtResultOCI.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtResultOCI.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtResultOCI.Enabled = False
         Me.txtResultOCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtResultOCI.Location = New System.Drawing.Point(607, 124)
@@ -2493,7 +2493,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtPiecemealAcquisition
         '
-        Me.txtPiecemealAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtPiecemealAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtPiecemealAcquisition.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPiecemealAcquisition.DecimalPoint = 0
         Me.txtPiecemealAcquisition.Enabled = False
@@ -2548,7 +2548,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtPiecemealDisposalCompany
         '
-        Me.txtPiecemealDisposalCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtPiecemealDisposalCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtPiecemealDisposalCompany.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPiecemealDisposalCompany.DecimalPoint = 0
         Me.txtPiecemealDisposalCompany.Enabled = False
@@ -2563,7 +2563,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtPiecemealDisposalGroup
         '
-        Me.txtPiecemealDisposalGroup.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtPiecemealDisposalGroup.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPiecemealDisposalGroup.Enabled = False
         Me.txtPiecemealDisposalGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPiecemealDisposalGroup.Location = New System.Drawing.Point(607, 150)
@@ -2575,7 +2575,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtPiecemealCostofInvestment
         '
-        Me.txtPiecemealCostofInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtPiecemealCostofInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtPiecemealCostofInvestment.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPiecemealCostofInvestment.DecimalPoint = 0
         Me.txtPiecemealCostofInvestment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2589,7 +2589,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtPiecemealDisposalProceed
         '
-        Me.txtPiecemealDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtPiecemealDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtPiecemealDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPiecemealDisposalProceed.DecimalPoint = 0
         Me.txtPiecemealDisposalProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2629,7 +2629,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtResult5Total
         '
-        Me.txtResult5Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtResult5Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtResult5Total.BackColor = System.Drawing.Color.White
         Me.txtResult5Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtResult5Total.DecimalPoint = 2
@@ -2655,7 +2655,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtResult5Rate
         '
-        Me.txtResult5Rate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtResult5Rate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtResult5Rate.BackColor = System.Drawing.Color.White
         Me.txtResult5Rate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtResult5Rate.DecimalPoint = 2
@@ -2671,7 +2671,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtResult5Compute
         '
-        Me.txtResult5Compute.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtResult5Compute.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtResult5Compute.BackColor = System.Drawing.Color.White
         Me.txtResult5Compute.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtResult5Compute.DecimalPoint = 2
@@ -2697,7 +2697,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtResult5Percentage
         '
-        Me.txtResult5Percentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtResult5Percentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtResult5Percentage.BackColor = System.Drawing.Color.White
         Me.txtResult5Percentage.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtResult5Percentage.DecimalPoint = 2
@@ -2733,7 +2733,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtResult5MI
         '
-        Me.txtResult5MI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.txtResult5MI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtResult5MI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtResult5MI.DecimalPoint = 2
         Me.txtResult5MI.Enabled = False
@@ -2753,7 +2753,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboResult5MI.assemblyName = "ObreRix"
         Me.cboResult5MI.BackColor = System.Drawing.Color.Transparent
         Me.cboResult5MI.ConnectionString = Nothing
-        Me.cboResult5MI.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboResult5MI.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboResult5MI.DecimalPoint = 0
         Me.cboResult5MI.IncludeField = Nothing
         Me.cboResult5MI.IncludeID = False
@@ -2762,7 +2762,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboResult5MI.MaxLength = Nothing
         Me.cboResult5MI.Name = "cboResult5MI"
         Me.cboResult5MI.OrderBy = Nothing
-        Me.cboResult5MI.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboResult5MI.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboResult5MI.ReturnValue = Nothing
         Me.cboResult5MI.RowsPerPage = 0
         Me.cboResult5MI.SetQuerry = Nothing
@@ -2786,7 +2786,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Location = New System.Drawing.Point(536, 77)
         Me.txtRemarks.Multiline = True
         Me.txtRemarks.Name = "txtRemarks"
@@ -2810,7 +2810,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboPerentageShareHolding.assemblyName = "ObreRix"
         Me.cboPerentageShareHolding.BackColor = System.Drawing.Color.Transparent
         Me.cboPerentageShareHolding.ConnectionString = Nothing
-        Me.cboPerentageShareHolding.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboPerentageShareHolding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPerentageShareHolding.DecimalPoint = 0
         Me.cboPerentageShareHolding.IncludeField = Nothing
         Me.cboPerentageShareHolding.IncludeID = False
@@ -2819,7 +2819,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboPerentageShareHolding.MaxLength = Nothing
         Me.cboPerentageShareHolding.Name = "cboPerentageShareHolding"
         Me.cboPerentageShareHolding.OrderBy = Nothing
-        Me.cboPerentageShareHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboPerentageShareHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPerentageShareHolding.ReturnValue = Nothing
         Me.cboPerentageShareHolding.RowsPerPage = 0
         Me.cboPerentageShareHolding.SetQuerry = Nothing
@@ -2849,7 +2849,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboPercentageInv.assemblyName = "ObreRix"
         Me.cboPercentageInv.BackColor = System.Drawing.Color.Transparent
         Me.cboPercentageInv.ConnectionString = Nothing
-        Me.cboPercentageInv.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboPercentageInv.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPercentageInv.DecimalPoint = 0
         Me.cboPercentageInv.IncludeField = Nothing
         Me.cboPercentageInv.IncludeID = False
@@ -2858,7 +2858,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboPercentageInv.MaxLength = Nothing
         Me.cboPercentageInv.Name = "cboPercentageInv"
         Me.cboPercentageInv.OrderBy = Nothing
-        Me.cboPercentageInv.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboPercentageInv.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPercentageInv.ReturnValue = Nothing
         Me.cboPercentageInv.RowsPerPage = 0
         Me.cboPercentageInv.SetQuerry = Nothing
@@ -2884,7 +2884,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboInvComp.assemblyName = "ObreRix"
         Me.cboInvComp.BackColor = System.Drawing.Color.Transparent
         Me.cboInvComp.ConnectionString = Nothing
-        Me.cboInvComp.DataType = DrateTix.FMerge_LookUp.intDataType.Any
+        Me.cboInvComp.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvComp.DecimalPoint = 0
         Me.cboInvComp.IncludeField = Nothing
         Me.cboInvComp.IncludeID = False
@@ -2893,7 +2893,7 @@ Partial Class Trx_GoodwillScheduleMain
         Me.cboInvComp.MaxLength = Nothing
         Me.cboInvComp.Name = "cboInvComp"
         Me.cboInvComp.OrderBy = Nothing
-        Me.cboInvComp.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboInvComp.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvComp.ReturnValue = Nothing
         Me.cboInvComp.RowsPerPage = 0
         Me.cboInvComp.SetQuerry = Nothing
@@ -2913,7 +2913,7 @@ Partial Class Trx_GoodwillScheduleMain
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(536, 129)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"

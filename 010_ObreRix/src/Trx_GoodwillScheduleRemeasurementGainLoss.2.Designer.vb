@@ -1,5 +1,5 @@
 Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -121,7 +121,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboShareOfTax.assemblyName = "ObreRix"
         Me.cboShareOfTax.BackColor = System.Drawing.Color.Transparent
         Me.cboShareOfTax.ConnectionString = Nothing
-        Me.cboShareOfTax.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboShareOfTax.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboShareOfTax.DecimalPoint = 0
         Me.cboShareOfTax.IncludeField = Nothing
         Me.cboShareOfTax.IncludeID = False
@@ -130,7 +130,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboShareOfTax.MaxLength = Nothing
         Me.cboShareOfTax.Name = "cboShareOfTax"
         Me.cboShareOfTax.OrderBy = Nothing
-        Me.cboShareOfTax.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLQuerry
+        Me.cboShareOfTax.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboShareOfTax.ReturnValue = Nothing
         Me.cboShareOfTax.RowsPerPage = 0
         Me.cboShareOfTax.SetQuerry = Nothing
@@ -156,7 +156,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboInvestmentSubsidiary.assemblyName = "ObreRix"
         Me.cboInvestmentSubsidiary.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestmentSubsidiary.ConnectionString = Nothing
-        Me.cboInvestmentSubsidiary.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboInvestmentSubsidiary.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestmentSubsidiary.DecimalPoint = 0
         Me.cboInvestmentSubsidiary.IncludeField = Nothing
         Me.cboInvestmentSubsidiary.IncludeID = False
@@ -165,7 +165,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboInvestmentSubsidiary.MaxLength = Nothing
         Me.cboInvestmentSubsidiary.Name = "cboInvestmentSubsidiary"
         Me.cboInvestmentSubsidiary.OrderBy = Nothing
-        Me.cboInvestmentSubsidiary.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLQuerry
+        Me.cboInvestmentSubsidiary.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestmentSubsidiary.ReturnValue = Nothing
         Me.cboInvestmentSubsidiary.RowsPerPage = 0
         Me.cboInvestmentSubsidiary.SetQuerry = Nothing
@@ -191,7 +191,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOCIAccCode.assemblyName = "ObreRix"
         Me.cboOCIAccCode.BackColor = System.Drawing.Color.Transparent
         Me.cboOCIAccCode.ConnectionString = Nothing
-        Me.cboOCIAccCode.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboOCIAccCode.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOCIAccCode.DecimalPoint = 0
         Me.cboOCIAccCode.IncludeField = Nothing
         Me.cboOCIAccCode.IncludeID = False
@@ -200,7 +200,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOCIAccCode.MaxLength = Nothing
         Me.cboOCIAccCode.Name = "cboOCIAccCode"
         Me.cboOCIAccCode.OrderBy = Nothing
-        Me.cboOCIAccCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLQuerry
+        Me.cboOCIAccCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOCIAccCode.ReturnValue = Nothing
         Me.cboOCIAccCode.RowsPerPage = 0
         Me.cboOCIAccCode.SetQuerry = Nothing
@@ -246,7 +246,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboShareOfResult.assemblyName = "ObreRix"
         Me.cboShareOfResult.BackColor = System.Drawing.Color.Transparent
         Me.cboShareOfResult.ConnectionString = Nothing
-        Me.cboShareOfResult.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboShareOfResult.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboShareOfResult.DecimalPoint = 0
         Me.cboShareOfResult.IncludeField = Nothing
         Me.cboShareOfResult.IncludeID = False
@@ -255,7 +255,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboShareOfResult.MaxLength = Nothing
         Me.cboShareOfResult.Name = "cboShareOfResult"
         Me.cboShareOfResult.OrderBy = Nothing
-        Me.cboShareOfResult.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLQuerry
+        Me.cboShareOfResult.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboShareOfResult.ReturnValue = Nothing
         Me.cboShareOfResult.RowsPerPage = 0
         Me.cboShareOfResult.SetQuerry = Nothing
@@ -302,7 +302,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboFairValueGainLoss.assemblyName = "ObreRix"
         Me.cboFairValueGainLoss.BackColor = System.Drawing.Color.Transparent
         Me.cboFairValueGainLoss.ConnectionString = Nothing
-        Me.cboFairValueGainLoss.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboFairValueGainLoss.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFairValueGainLoss.DecimalPoint = 0
         Me.cboFairValueGainLoss.IncludeField = Nothing
         Me.cboFairValueGainLoss.IncludeID = False
@@ -311,7 +311,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboFairValueGainLoss.MaxLength = Nothing
         Me.cboFairValueGainLoss.Name = "cboFairValueGainLoss"
         Me.cboFairValueGainLoss.OrderBy = Nothing
-        Me.cboFairValueGainLoss.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLQuerry
+        Me.cboFairValueGainLoss.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFairValueGainLoss.ReturnValue = Nothing
         Me.cboFairValueGainLoss.RowsPerPage = 0
         Me.cboFairValueGainLoss.SetQuerry = Nothing
@@ -337,7 +337,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboInvestmentAssociates.assemblyName = "ObreRix"
         Me.cboInvestmentAssociates.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestmentAssociates.ConnectionString = Nothing
-        Me.cboInvestmentAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboInvestmentAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestmentAssociates.DecimalPoint = 0
         Me.cboInvestmentAssociates.IncludeField = Nothing
         Me.cboInvestmentAssociates.IncludeID = False
@@ -346,7 +346,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboInvestmentAssociates.MaxLength = Nothing
         Me.cboInvestmentAssociates.Name = "cboInvestmentAssociates"
         Me.cboInvestmentAssociates.OrderBy = Nothing
-        Me.cboInvestmentAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLQuerry
+        Me.cboInvestmentAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestmentAssociates.ReturnValue = Nothing
         Me.cboInvestmentAssociates.RowsPerPage = 0
         Me.cboInvestmentAssociates.SetQuerry = Nothing
@@ -413,7 +413,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOtherIncome.assemblyName = "ObreRix"
         Me.cboOtherIncome.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherIncome.ConnectionString = Nothing
-        Me.cboOtherIncome.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboOtherIncome.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherIncome.DecimalPoint = 0
         Me.cboOtherIncome.IncludeField = Nothing
         Me.cboOtherIncome.IncludeID = False
@@ -422,7 +422,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOtherIncome.MaxLength = Nothing
         Me.cboOtherIncome.Name = "cboOtherIncome"
         Me.cboOtherIncome.OrderBy = Nothing
-        Me.cboOtherIncome.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLQuerry
+        Me.cboOtherIncome.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherIncome.ReturnValue = Nothing
         Me.cboOtherIncome.RowsPerPage = 0
         Me.cboOtherIncome.SetQuerry = Nothing
@@ -448,7 +448,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboAccImpairment.assemblyName = "ObreRix"
         Me.cboAccImpairment.BackColor = System.Drawing.Color.Transparent
         Me.cboAccImpairment.ConnectionString = Nothing
-        Me.cboAccImpairment.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboAccImpairment.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAccImpairment.DecimalPoint = 0
         Me.cboAccImpairment.IncludeField = Nothing
         Me.cboAccImpairment.IncludeID = False
@@ -457,7 +457,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboAccImpairment.MaxLength = Nothing
         Me.cboAccImpairment.Name = "cboAccImpairment"
         Me.cboAccImpairment.OrderBy = Nothing
-        Me.cboAccImpairment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLQuerry
+        Me.cboAccImpairment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAccImpairment.ReturnValue = Nothing
         Me.cboAccImpairment.RowsPerPage = 0
         Me.cboAccImpairment.SetQuerry = Nothing
@@ -576,7 +576,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOthOtherIncome.assemblyName = "ObreRix"
         Me.cboOthOtherIncome.BackColor = System.Drawing.Color.Transparent
         Me.cboOthOtherIncome.ConnectionString = Nothing
-        Me.cboOthOtherIncome.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboOthOtherIncome.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOthOtherIncome.DecimalPoint = 0
         Me.cboOthOtherIncome.IncludeField = Nothing
         Me.cboOthOtherIncome.IncludeID = False
@@ -585,7 +585,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOthOtherIncome.MaxLength = Nothing
         Me.cboOthOtherIncome.Name = "cboOthOtherIncome"
         Me.cboOthOtherIncome.OrderBy = Nothing
-        Me.cboOthOtherIncome.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLQuerry
+        Me.cboOthOtherIncome.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOthOtherIncome.ReturnValue = Nothing
         Me.cboOthOtherIncome.RowsPerPage = 0
         Me.cboOthOtherIncome.SetQuerry = Nothing
@@ -621,7 +621,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOthInvestmentSubsidiary.assemblyName = "ObreRix"
         Me.cboOthInvestmentSubsidiary.BackColor = System.Drawing.Color.Transparent
         Me.cboOthInvestmentSubsidiary.ConnectionString = Nothing
-        Me.cboOthInvestmentSubsidiary.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboOthInvestmentSubsidiary.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOthInvestmentSubsidiary.DecimalPoint = 0
         Me.cboOthInvestmentSubsidiary.IncludeField = Nothing
         Me.cboOthInvestmentSubsidiary.IncludeID = False
@@ -630,7 +630,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOthInvestmentSubsidiary.MaxLength = Nothing
         Me.cboOthInvestmentSubsidiary.Name = "cboOthInvestmentSubsidiary"
         Me.cboOthInvestmentSubsidiary.OrderBy = Nothing
-        Me.cboOthInvestmentSubsidiary.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLQuerry
+        Me.cboOthInvestmentSubsidiary.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOthInvestmentSubsidiary.ReturnValue = Nothing
         Me.cboOthInvestmentSubsidiary.RowsPerPage = 0
         Me.cboOthInvestmentSubsidiary.SetQuerry = Nothing
@@ -676,7 +676,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOthInvestmentAssociates.assemblyName = "ObreRix"
         Me.cboOthInvestmentAssociates.BackColor = System.Drawing.Color.Transparent
         Me.cboOthInvestmentAssociates.ConnectionString = Nothing
-        Me.cboOthInvestmentAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboOthInvestmentAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOthInvestmentAssociates.DecimalPoint = 0
         Me.cboOthInvestmentAssociates.IncludeField = Nothing
         Me.cboOthInvestmentAssociates.IncludeID = False
@@ -685,7 +685,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOthInvestmentAssociates.MaxLength = Nothing
         Me.cboOthInvestmentAssociates.Name = "cboOthInvestmentAssociates"
         Me.cboOthInvestmentAssociates.OrderBy = Nothing
-        Me.cboOthInvestmentAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLQuerry
+        Me.cboOthInvestmentAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOthInvestmentAssociates.ReturnValue = Nothing
         Me.cboOthInvestmentAssociates.RowsPerPage = 0
         Me.cboOthInvestmentAssociates.SetQuerry = Nothing
@@ -756,8 +756,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numAdjRemeasurementBeforeOCIGrp
         '
-        Me.numAdjRemeasurementBeforeOCIGrp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NumberNegative
-        Me.numAdjRemeasurementBeforeOCIGrp.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalType
+        Me.numAdjRemeasurementBeforeOCIGrp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAdjRemeasurementBeforeOCIGrp.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAdjRemeasurementBeforeOCIGrp.DecimalPoint = 0
         Me.numAdjRemeasurementBeforeOCIGrp.Enabled = False
         Me.numAdjRemeasurementBeforeOCIGrp.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -780,8 +780,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numRecognisedCompLvl
         '
-        Me.numRecognisedCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NumberNegative
-        Me.numRecognisedCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalType
+        Me.numRecognisedCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numRecognisedCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRecognisedCompLvl.DecimalPoint = 0
         Me.numRecognisedCompLvl.Enabled = False
         Me.numRecognisedCompLvl.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -804,8 +804,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numRemainFVReserveCompLvl
         '
-        Me.numRemainFVReserveCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NumberAllowNegative
-        Me.numRemainFVReserveCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalType
+        Me.numRemainFVReserveCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numRemainFVReserveCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainFVReserveCompLvl.DecimalPoint = 0
         Me.numRemainFVReserveCompLvl.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainFVReserveCompLvl.Location = New System.Drawing.Point(500, 107)
@@ -835,8 +835,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numRemainPostAcqReserveCurYr
         '
-        Me.numRemainPostAcqReserveCurYr.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NumberNegative
-        Me.numRemainPostAcqReserveCurYr.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalType
+        Me.numRemainPostAcqReserveCurYr.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numRemainPostAcqReserveCurYr.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainPostAcqReserveCurYr.DecimalPoint = 0
         Me.numRemainPostAcqReserveCurYr.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainPostAcqReserveCurYr.Location = New System.Drawing.Point(500, 182)
@@ -857,8 +857,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numRemainTotalRemeasurementOCI
         '
-        Me.numRemainTotalRemeasurementOCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NumberNegative
-        Me.numRemainTotalRemeasurementOCI.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalType
+        Me.numRemainTotalRemeasurementOCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numRemainTotalRemeasurementOCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainTotalRemeasurementOCI.DecimalPoint = 0
         Me.numRemainTotalRemeasurementOCI.Enabled = False
     End Sub

@@ -5,7 +5,7 @@ Imports FMergeBusiness
 Imports FMergeReport.FMergeSQLReport
 
 Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Required by the Windows Form Designer
 

@@ -33,8 +33,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numRemainFVTPLCompCurYear
         '
-        Me.numRemainFVTPLCompCurYear.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numRemainFVTPLCompCurYear.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numRemainFVTPLCompCurYear.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainFVTPLCompCurYear.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainFVTPLCompCurYear.DecimalPoint = 0
         Me.numRemainFVTPLCompCurYear.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainFVTPLCompCurYear.Location = New System.Drawing.Point(500, 82)
@@ -55,8 +55,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numRemainFVTPLCompBF
         '
-        Me.numRemainFVTPLCompBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numRemainFVTPLCompBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numRemainFVTPLCompBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainFVTPLCompBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainFVTPLCompBF.DecimalPoint = 0
         Me.numRemainFVTPLCompBF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainFVTPLCompBF.Location = New System.Drawing.Point(500, 57)
@@ -95,8 +95,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numRemainTotalRemeasurementCompany
         '
-        Me.numRemainTotalRemeasurementCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numRemainTotalRemeasurementCompany.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numRemainTotalRemeasurementCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainTotalRemeasurementCompany.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainTotalRemeasurementCompany.DecimalPoint = 0
         Me.numRemainTotalRemeasurementCompany.Enabled = False
         Me.numRemainTotalRemeasurementCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -110,8 +110,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numRemainFVTPL
         '
-        Me.numRemainFVTPL.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numRemainFVTPL.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numRemainFVTPL.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainFVTPL.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainFVTPL.DecimalPoint = 0
         Me.numRemainFVTPL.Enabled = False
         Me.numRemainFVTPL.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -125,8 +125,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numRemainImpairmentGoodwill
         '
-        Me.numRemainImpairmentGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numRemainImpairmentGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numRemainImpairmentGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainImpairmentGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainImpairmentGoodwill.DecimalPoint = 0
         Me.numRemainImpairmentGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainImpairmentGoodwill.Location = New System.Drawing.Point(500, 207)
@@ -138,8 +138,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numRemainPostAcqReserve
         '
-        Me.numRemainPostAcqReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numRemainPostAcqReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numRemainPostAcqReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainPostAcqReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainPostAcqReserve.DecimalPoint = 0
         Me.numRemainPostAcqReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainPostAcqReserve.Location = New System.Drawing.Point(500, 157)
@@ -151,8 +151,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numRemainCOI
         '
-        Me.numRemainCOI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeOnly
-        Me.numRemainCOI.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numRemainCOI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numRemainCOI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainCOI.DecimalPoint = 0
         Me.numRemainCOI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainCOI.Location = New System.Drawing.Point(500, 32)
@@ -164,8 +164,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numFairValueRemain
         '
-        Me.numFairValueRemain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeOnly
-        Me.numFairValueRemain.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numFairValueRemain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numFairValueRemain.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numFairValueRemain.DecimalPoint = 0
         Me.numFairValueRemain.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numFairValueRemain.Location = New System.Drawing.Point(500, 7)
@@ -271,8 +271,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthAdjRemeasurementBeforeOCIGrp
         '
-        Me.numOthAdjRemeasurementBeforeOCIGrp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numOthAdjRemeasurementBeforeOCIGrp.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOthAdjRemeasurementBeforeOCIGrp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOthAdjRemeasurementBeforeOCIGrp.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthAdjRemeasurementBeforeOCIGrp.DecimalPoint = 0
         Me.numOthAdjRemeasurementBeforeOCIGrp.Enabled = False
         Me.numOthAdjRemeasurementBeforeOCIGrp.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -295,8 +295,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthRecognisedCompLvl
         '
-        Me.numOthRecognisedCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numOthRecognisedCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOthRecognisedCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOthRecognisedCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRecognisedCompLvl.DecimalPoint = 0
         Me.numOthRecognisedCompLvl.Enabled = False
         Me.numOthRecognisedCompLvl.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -319,8 +319,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthRemainFVReserveCompLvl
         '
-        Me.numOthRemainFVReserveCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeOnly
-        Me.numOthRemainFVReserveCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOthRemainFVReserveCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numOthRemainFVReserveCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRemainFVReserveCompLvl.DecimalPoint = 0
         Me.numOthRemainFVReserveCompLvl.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthRemainFVReserveCompLvl.Location = New System.Drawing.Point(426, 116)
@@ -341,8 +341,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthRemainTotalRemeasurementOCI
         '
-        Me.numOthRemainTotalRemeasurementOCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numOthRemainTotalRemeasurementOCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOthRemainTotalRemeasurementOCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOthRemainTotalRemeasurementOCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRemainTotalRemeasurementOCI.DecimalPoint = 0
         Me.numOthRemainTotalRemeasurementOCI.Enabled = False
         Me.numOthRemainTotalRemeasurementOCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -365,8 +365,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthRemainFVTPLCompCurYear
         '
-        Me.numOthRemainFVTPLCompCurYear.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numOthRemainFVTPLCompCurYear.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOthRemainFVTPLCompCurYear.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOthRemainFVTPLCompCurYear.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRemainFVTPLCompCurYear.DecimalPoint = 0
         Me.numOthRemainFVTPLCompCurYear.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthRemainFVTPLCompCurYear.Location = New System.Drawing.Point(426, 90)
@@ -387,8 +387,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthRemainFVTPLCompBF
         '
-        Me.numOthRemainFVTPLCompBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numOthRemainFVTPLCompBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOthRemainFVTPLCompBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOthRemainFVTPLCompBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRemainFVTPLCompBF.DecimalPoint = 0
         Me.numOthRemainFVTPLCompBF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthRemainFVTPLCompBF.Location = New System.Drawing.Point(426, 64)
@@ -418,8 +418,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthRemainTotalRemeasurementCompany
         '
-        Me.numOthRemainTotalRemeasurementCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numOthRemainTotalRemeasurementCompany.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOthRemainTotalRemeasurementCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOthRemainTotalRemeasurementCompany.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRemainTotalRemeasurementCompany.DecimalPoint = 0
         Me.numOthRemainTotalRemeasurementCompany.Enabled = False
         Me.numOthRemainTotalRemeasurementCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -433,8 +433,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthRemainCOI
         '
-        Me.numOthRemainCOI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeOnly
-        Me.numOthRemainCOI.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOthRemainCOI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numOthRemainCOI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRemainCOI.DecimalPoint = 0
         Me.numOthRemainCOI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthRemainCOI.Location = New System.Drawing.Point(426, 38)
@@ -446,8 +446,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthFairValueRemain
         '
-        Me.numOthFairValueRemain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeOnly
-        Me.numOthFairValueRemain.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOthFairValueRemain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numOthFairValueRemain.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthFairValueRemain.DecimalPoint = 0
         Me.numOthFairValueRemain.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthFairValueRemain.Location = New System.Drawing.Point(426, 12)
@@ -524,7 +524,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboMI_PL.MaxLength = Nothing
         Me.cboMI_PL.Name = "cboMI_PL"
         Me.cboMI_PL.OrderBy = Nothing
-        Me.cboMI_PL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextBox
+        Me.cboMI_PL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMI_PL.ReturnValue = Nothing
         Me.cboMI_PL.RowsPerPage = 0
         Me.cboMI_PL.SetQuerry = Nothing
@@ -553,8 +553,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOCIPercentage
         '
-        Me.numOCIPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeOnly
-        Me.numOCIPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOCIPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numOCIPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCIPercentage.DecimalPoint = 13
         Me.numOCIPercentage.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCIPercentage.Location = New System.Drawing.Point(534, 3)
@@ -625,8 +625,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOCINCITotal
         '
-        Me.numOCINCITotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numOCINCITotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOCINCITotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOCINCITotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCINCITotal.DecimalPoint = 0
         Me.numOCINCITotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCINCITotal.Location = New System.Drawing.Point(12, 135)
@@ -639,8 +639,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numWriteOffNCI
         '
-        Me.numWriteOffNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numWriteOffNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numWriteOffNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numWriteOffNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOffNCI.DecimalPoint = 0
         Me.numWriteOffNCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numWriteOffNCI.Location = New System.Drawing.Point(12, 54)
@@ -653,8 +653,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numReserveNCI
         '
-        Me.numReserveNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numReserveNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numReserveNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numReserveNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserveNCI.DecimalPoint = 0
         Me.numReserveNCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numReserveNCI.Location = New System.Drawing.Point(12, 81)
@@ -667,8 +667,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOtherGoodwillNCI
         '
-        Me.numOtherGoodwillNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numOtherGoodwillNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOtherGoodwillNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOtherGoodwillNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwillNCI.DecimalPoint = 0
         Me.numOtherGoodwillNCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOtherGoodwillNCI.Location = New System.Drawing.Point(12, 108)
@@ -681,8 +681,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOCITaxTotal
         '
-        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numOCITaxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOCITaxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCITaxTotal.DecimalPoint = 0
         Me.numOCITaxTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCITaxTotal.Location = New System.Drawing.Point(475, 186)
@@ -695,8 +695,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOCIAmountTotal
         '
-        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numOCIAmountTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOCIAmountTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCIAmountTotal.DecimalPoint = 0
         Me.numOCIAmountTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCIAmountTotal.Location = New System.Drawing.Point(342, 186)
@@ -729,8 +729,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOtherGoodwillTax
         '
-        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numOtherGoodwillTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOtherGoodwillTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwillTax.DecimalPoint = 0
         Me.numOtherGoodwillTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOtherGoodwillTax.Location = New System.Drawing.Point(476, 159)
@@ -742,8 +742,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numReserveTax
         '
-        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numReserveTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numReserveTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserveTax.DecimalPoint = 0
         Me.numReserveTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numReserveTax.Location = New System.Drawing.Point(476, 132)
@@ -755,8 +755,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numWriteOffTax
         '
-        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ZeroAndPositive
-        Me.numWriteOffTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numWriteOffTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOffTax.DecimalPoint = 0
         Me.numWriteOffTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numWriteOffTax.Location = New System.Drawing.Point(476, 105)

@@ -1,7 +1,7 @@
 Imports FMergeBusiness
 
 Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "VariableDeclaration"
 

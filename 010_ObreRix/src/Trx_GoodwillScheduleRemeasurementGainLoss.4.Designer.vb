@@ -1,5 +1,5 @@
 Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -15,7 +15,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOtherGoodwillOCISub.assemblyName = "ValsaNo"
         Me.cboOtherGoodwillOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwillOCISub.ConnectionString = Nothing
-        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwillOCISub.DecimalPoint = 0
         Me.cboOtherGoodwillOCISub.IncludeField = Nothing
         Me.cboOtherGoodwillOCISub.IncludeID = False
@@ -24,7 +24,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOtherGoodwillOCISub.MaxLength = Nothing
         Me.cboOtherGoodwillOCISub.Name = "cboOtherGoodwillOCISub"
         Me.cboOtherGoodwillOCISub.OrderBy = Nothing
-        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwillOCISub.ReturnValue = Nothing
         Me.cboOtherGoodwillOCISub.RowsPerPage = 0
         Me.cboOtherGoodwillOCISub.SetQuerry = Nothing
@@ -41,7 +41,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboReserveOCISub.assemblyName = "ValsaNo"
         Me.cboReserveOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboReserveOCISub.ConnectionString = Nothing
-        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserveOCISub.DecimalPoint = 0
         Me.cboReserveOCISub.IncludeField = Nothing
         Me.cboReserveOCISub.IncludeID = False
@@ -50,7 +50,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboReserveOCISub.MaxLength = Nothing
         Me.cboReserveOCISub.Name = "cboReserveOCISub"
         Me.cboReserveOCISub.OrderBy = Nothing
-        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserveOCISub.ReturnValue = Nothing
         Me.cboReserveOCISub.RowsPerPage = 0
         Me.cboReserveOCISub.SetQuerry = Nothing
@@ -67,7 +67,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboWriteOffOCISub.assemblyName = "ValsaNo"
         Me.cboWriteOffOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboWriteOffOCISub.ConnectionString = Nothing
-        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboWriteOffOCISub.DecimalPoint = 0
         Me.cboWriteOffOCISub.IncludeField = Nothing
         Me.cboWriteOffOCISub.IncludeID = False
@@ -76,7 +76,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboWriteOffOCISub.MaxLength = Nothing
         Me.cboWriteOffOCISub.Name = "cboWriteOffOCISub"
         Me.cboWriteOffOCISub.OrderBy = Nothing
-        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboWriteOffOCISub.ReturnValue = Nothing
         Me.cboWriteOffOCISub.RowsPerPage = 0
         Me.cboWriteOffOCISub.SetQuerry = Nothing
@@ -93,7 +93,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOtherGoodwill.assemblyName = "ObreRix"
         Me.cboOtherGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwill.ConnectionString = Nothing
-        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwill.DecimalPoint = 0
         Me.cboOtherGoodwill.IncludeField = Nothing
         Me.cboOtherGoodwill.IncludeID = False
@@ -102,7 +102,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboOtherGoodwill.MaxLength = Nothing
         Me.cboOtherGoodwill.Name = "cboOtherGoodwill"
         Me.cboOtherGoodwill.OrderBy = Nothing
-        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwill.ReturnValue = Nothing
         Me.cboOtherGoodwill.RowsPerPage = 0
         Me.cboOtherGoodwill.SetQuerry = Nothing
@@ -113,8 +113,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOtherGoodwill
         '
-        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Not_Allow
-        Me.numOtherGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Currency
+        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOtherGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwill.DecimalPoint = 0
         Me.numOtherGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOtherGoodwill.Location = New System.Drawing.Point(343, 159)
@@ -126,8 +126,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numReserve
         '
-        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Not_Allow
-        Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Currency
+        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserve.DecimalPoint = 0
         Me.numReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numReserve.Location = New System.Drawing.Point(343, 132)
@@ -139,8 +139,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numWriteOff
         '
-        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Not_Allow
-        Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.Currency
+        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOff.DecimalPoint = 0
         Me.numWriteOff.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numWriteOff.Location = New System.Drawing.Point(343, 105)
@@ -158,7 +158,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboReserve.assemblyName = "ObreRix"
         Me.cboReserve.BackColor = System.Drawing.Color.Transparent
         Me.cboReserve.ConnectionString = Nothing
-        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserve.DecimalPoint = 0
         Me.cboReserve.IncludeField = Nothing
         Me.cboReserve.IncludeID = False
@@ -167,7 +167,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboReserve.MaxLength = Nothing
         Me.cboReserve.Name = "cboReserve"
         Me.cboReserve.OrderBy = Nothing
-        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserve.ReturnValue = Nothing
         Me.cboReserve.RowsPerPage = 0
         Me.cboReserve.SetQuerry = Nothing
@@ -193,7 +193,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboWriteOff.assemblyName = "ObreRix"
         Me.cboWriteOff.BackColor = System.Drawing.Color.Transparent
         Me.cboWriteOff.ConnectionString = Nothing
-        Me.cboWriteOff.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboWriteOff.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboWriteOff.DecimalPoint = 0
         Me.cboWriteOff.IncludeField = Nothing
         Me.cboWriteOff.IncludeID = False
@@ -202,7 +202,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboWriteOff.MaxLength = Nothing
         Me.cboWriteOff.Name = "cboWriteOff"
         Me.cboWriteOff.OrderBy = Nothing
-        Me.cboWriteOff.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboWriteOff.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboWriteOff.ReturnValue = Nothing
         Me.cboWriteOff.RowsPerPage = 0
         Me.cboWriteOff.SetQuerry = Nothing
@@ -231,7 +231,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'txtOCIAggregateCode
         '
-        Me.txtOCIAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.txtOCIAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtOCIAggregateCode.Location = New System.Drawing.Point(534, 6)
         Me.txtOCIAggregateCode.MaxLength = 100
         Me.txtOCIAggregateCode.Name = "txtOCIAggregateCode"
@@ -285,7 +285,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResultFVReserveCompLvl
         '
-        Me.numResultFVReserveCompLvl.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numResultFVReserveCompLvl.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultFVReserveCompLvl.Enabled = False
         Me.numResultFVReserveCompLvl.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultFVReserveCompLvl.Location = New System.Drawing.Point(716, 98)
@@ -317,7 +317,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResultCOI
         '
-        Me.numResultCOI.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numResultCOI.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultCOI.Enabled = False
         Me.numResultCOI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultCOI.Location = New System.Drawing.Point(716, 29)
@@ -359,7 +359,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResultRemeasurementShareHeldPriorSubsi
         '
-        Me.numResultRemeasurementShareHeldPriorSubsi.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numResultRemeasurementShareHeldPriorSubsi.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultRemeasurementShareHeldPriorSubsi.Enabled = False
         Me.numResultRemeasurementShareHeldPriorSubsi.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultRemeasurementShareHeldPriorSubsi.Location = New System.Drawing.Point(716, 259)
@@ -371,7 +371,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResultOtherCI
         '
-        Me.numResultOtherCI.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numResultOtherCI.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultOtherCI.Enabled = False
         Me.numResultOtherCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultOtherCI.Location = New System.Drawing.Point(716, 236)
@@ -383,7 +383,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResultFVTPL
         '
-        Me.numResultFVTPL.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numResultFVTPL.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultFVTPL.Enabled = False
         Me.numResultFVTPL.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultFVTPL.Location = New System.Drawing.Point(716, 213)
@@ -395,7 +395,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResultImpairmentGoodwill
         '
-        Me.numResultImpairmentGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numResultImpairmentGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultImpairmentGoodwill.Enabled = False
         Me.numResultImpairmentGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultImpairmentGoodwill.Location = New System.Drawing.Point(716, 190)
@@ -407,7 +407,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResultPostAcqReserveCurYr
         '
-        Me.numResultPostAcqReserveCurYr.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numResultPostAcqReserveCurYr.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultPostAcqReserveCurYr.Enabled = False
         Me.numResultPostAcqReserveCurYr.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultPostAcqReserveCurYr.Location = New System.Drawing.Point(716, 167)
@@ -419,7 +419,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResultPostAcqReserve
         '
-        Me.numResultPostAcqReserve.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numResultPostAcqReserve.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultPostAcqReserve.Enabled = False
         Me.numResultPostAcqReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultPostAcqReserve.Location = New System.Drawing.Point(716, 144)
@@ -431,7 +431,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResultTotalRemeasurementCompany
         '
-        Me.numResultTotalRemeasurementCompany.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numResultTotalRemeasurementCompany.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultTotalRemeasurementCompany.Enabled = False
         Me.numResultTotalRemeasurementCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultTotalRemeasurementCompany.Location = New System.Drawing.Point(716, 121)
@@ -443,7 +443,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResultFVTPLCompCurYear
         '
-        Me.numResultFVTPLCompCurYear.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numResultFVTPLCompCurYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultFVTPLCompCurYear.Enabled = False
         Me.numResultFVTPLCompCurYear.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultFVTPLCompCurYear.Location = New System.Drawing.Point(716, 75)
@@ -455,7 +455,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResultFVTPLCompBF
         '
-        Me.numResultFVTPLCompBF.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numResultFVTPLCompBF.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultFVTPLCompBF.Enabled = False
         Me.numResultFVTPLCompBF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultFVTPLCompBF.Location = New System.Drawing.Point(716, 52)
@@ -467,7 +467,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numFairValueResult
         '
-        Me.numFairValueResult.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numFairValueResult.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numFairValueResult.Enabled = False
         Me.numFairValueResult.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numFairValueResult.Location = New System.Drawing.Point(716, 6)
@@ -616,7 +616,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthResultFVReserveCompLvl
         '
-        Me.numOthResultFVReserveCompLvl.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numOthResultFVReserveCompLvl.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultFVReserveCompLvl.Enabled = False
         Me.numOthResultFVReserveCompLvl.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultFVReserveCompLvl.Location = New System.Drawing.Point(647, 94)
@@ -628,7 +628,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthResultCOI
         '
-        Me.numOthResultCOI.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numOthResultCOI.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultCOI.Enabled = False
         Me.numOthResultCOI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultCOI.Location = New System.Drawing.Point(647, 28)
@@ -651,7 +651,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthResultRemeasurementShareHeldPriorSubsi
         '
-        Me.numOthResultRemeasurementShareHeldPriorSubsi.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numOthResultRemeasurementShareHeldPriorSubsi.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultRemeasurementShareHeldPriorSubsi.Enabled = False
         Me.numOthResultRemeasurementShareHeldPriorSubsi.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultRemeasurementShareHeldPriorSubsi.Location = New System.Drawing.Point(647, 161)
@@ -663,7 +663,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthResultOtherCI
         '
-        Me.numOthResultOtherCI.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numOthResultOtherCI.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultOtherCI.Enabled = False
         Me.numOthResultOtherCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultOtherCI.Location = New System.Drawing.Point(647, 139)
@@ -675,7 +675,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthResultTotalRemeasurementCompany
         '
-        Me.numOthResultTotalRemeasurementCompany.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numOthResultTotalRemeasurementCompany.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultTotalRemeasurementCompany.Enabled = False
         Me.numOthResultTotalRemeasurementCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultTotalRemeasurementCompany.Location = New System.Drawing.Point(647, 116)
@@ -687,7 +687,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthResultFVTPLCompCurYear
         '
-        Me.numOthResultFVTPLCompCurYear.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numOthResultFVTPLCompCurYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultFVTPLCompCurYear.Enabled = False
         Me.numOthResultFVTPLCompCurYear.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultFVTPLCompCurYear.Location = New System.Drawing.Point(647, 72)
@@ -699,7 +699,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthResultFVTPLCompBF
         '
-        Me.numOthResultFVTPLCompBF.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numOthResultFVTPLCompBF.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultFVTPLCompBF.Enabled = False
         Me.numOthResultFVTPLCompBF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultFVTPLCompBF.Location = New System.Drawing.Point(647, 50)
@@ -711,7 +711,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numOthFairValueResult
         '
-        Me.numOthFairValueResult.DataType = DrateTix.FMerge_TextBox.intDataType.VarChar
+        Me.numOthFairValueResult.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthFairValueResult.Enabled = False
     End Sub
 

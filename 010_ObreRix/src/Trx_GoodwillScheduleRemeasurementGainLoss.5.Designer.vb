@@ -1,5 +1,5 @@
 Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -76,7 +76,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Location = New System.Drawing.Point(529, 75)
         Me.txtRemarks.Multiline = True
         Me.txtRemarks.Name = "txtRemarks"
@@ -100,7 +100,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboPerentageShareHolding.assemblyName = "ObreRix"
         Me.cboPerentageShareHolding.BackColor = System.Drawing.Color.Transparent
         Me.cboPerentageShareHolding.ConnectionString = Nothing
-        Me.cboPerentageShareHolding.DataType = DrateTix.FMerge_LookUp.intDataType.[Integer]
+        Me.cboPerentageShareHolding.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboPerentageShareHolding.DecimalPoint = 0
         Me.cboPerentageShareHolding.IncludeField = Nothing
         Me.cboPerentageShareHolding.IncludeID = False
@@ -109,7 +109,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboPerentageShareHolding.MaxLength = Nothing
         Me.cboPerentageShareHolding.Name = "cboPerentageShareHolding"
         Me.cboPerentageShareHolding.OrderBy = Nothing
-        Me.cboPerentageShareHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[False]
+        Me.cboPerentageShareHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboPerentageShareHolding.ReturnValue = Nothing
         Me.cboPerentageShareHolding.RowsPerPage = 0
         Me.cboPerentageShareHolding.SetQuerry = Nothing
@@ -142,7 +142,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(529, 127)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -157,7 +157,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboInvComp.assemblyName = "ObreRix"
         Me.cboInvComp.BackColor = System.Drawing.Color.Transparent
         Me.cboInvComp.ConnectionString = Nothing
-        Me.cboInvComp.DataType = DrateTix.FMerge_LookUp.intDataType.[Integer]
+        Me.cboInvComp.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboInvComp.DecimalPoint = 0
         Me.cboInvComp.IncludeField = Nothing
         Me.cboInvComp.IncludeID = False
@@ -166,7 +166,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboInvComp.MaxLength = Nothing
         Me.cboInvComp.Name = "cboInvComp"
         Me.cboInvComp.OrderBy = Nothing
-        Me.cboInvComp.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[False]
+        Me.cboInvComp.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboInvComp.ReturnValue = Nothing
         Me.cboInvComp.RowsPerPage = 0
         Me.cboInvComp.SetQuerry = Nothing

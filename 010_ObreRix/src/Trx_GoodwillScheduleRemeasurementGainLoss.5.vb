@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On 
 
 Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     ''' <summary>
     ''' Each step runs only if the one before it succeeds: rights check, user confirmation, record

@@ -1,5 +1,5 @@
 Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents btnRemainPostAcqReserve As System.Windows.Forms.Button
     Friend WithEvents btnFairValueRemain As System.Windows.Forms.Button

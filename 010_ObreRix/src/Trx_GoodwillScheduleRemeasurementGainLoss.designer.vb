@@ -366,7 +366,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboType.assemblyName = "ObreRix"
         Me.cboType.BackColor = System.Drawing.Color.Transparent
         Me.cboType.ConnectionString = Nothing
-        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboType.DecimalPoint = 0
         Me.cboType.IncludeField = Nothing
         Me.cboType.IncludeID = False
@@ -375,7 +375,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboType.MaxLength = Nothing
         Me.cboType.Name = "cboType"
         Me.cboType.OrderBy = Nothing
-        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextBox
+        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboType.ReturnValue = Nothing
         Me.cboType.RowsPerPage = 0
         Me.cboType.SetQuerry = Nothing
@@ -430,7 +430,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -439,7 +439,7 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextBox
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -506,8 +506,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numVariance
         '
-        Me.numVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow_Negative_No_Bracket
-        Me.numVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberWithDecimal
+        Me.numVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numVariance.DecimalPoint = 7
         Me.numVariance.Enabled = False
         Me.numVariance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -520,8 +520,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numTB1TotalCredit
         '
-        Me.numTB1TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow_Negative_No_Bracket
-        Me.numTB1TotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberWithDecimal
+        Me.numTB1TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numTB1TotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB1TotalCredit.DecimalPoint = 7
         Me.numTB1TotalCredit.Enabled = False
         Me.numTB1TotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -543,8 +543,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numTB1TotalDebit
         '
-        Me.numTB1TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow_Negative_No_Bracket
-        Me.numTB1TotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberWithDecimal
+        Me.numTB1TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numTB1TotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTB1TotalDebit.DecimalPoint = 7
         Me.numTB1TotalDebit.Enabled = False
         Me.numTB1TotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -584,8 +584,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResult1TotalCredit
         '
-        Me.numResult1TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow_Negative_No_Bracket
-        Me.numResult1TotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberWithDecimal
+        Me.numResult1TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numResult1TotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numResult1TotalCredit.DecimalPoint = 7
         Me.numResult1TotalCredit.Enabled = False
         Me.numResult1TotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -607,8 +607,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResult1TotalDebit
         '
-        Me.numResult1TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow_Negative_No_Bracket
-        Me.numResult1TotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberWithDecimal
+        Me.numResult1TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numResult1TotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numResult1TotalDebit.DecimalPoint = 7
         Me.numResult1TotalDebit.Enabled = False
         Me.numResult1TotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -666,8 +666,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResult2CurYrTotalCredit
         '
-        Me.numResult2CurYrTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow_Negative_No_Bracket
-        Me.numResult2CurYrTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberWithDecimal
+        Me.numResult2CurYrTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numResult2CurYrTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numResult2CurYrTotalCredit.DecimalPoint = 7
         Me.numResult2CurYrTotalCredit.Enabled = False
         Me.numResult2CurYrTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -680,8 +680,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResult2CurYrTotalDebit
         '
-        Me.numResult2CurYrTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow_Negative_No_Bracket
-        Me.numResult2CurYrTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberWithDecimal
+        Me.numResult2CurYrTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numResult2CurYrTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numResult2CurYrTotalDebit.DecimalPoint = 7
         Me.numResult2CurYrTotalDebit.Enabled = False
         Me.numResult2CurYrTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -694,8 +694,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResult2ShareofTaxCredit
         '
-        Me.numResult2ShareofTaxCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow_Negative_No_Bracket
-        Me.numResult2ShareofTaxCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberWithDecimal
+        Me.numResult2ShareofTaxCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numResult2ShareofTaxCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numResult2ShareofTaxCredit.DecimalPoint = 7
         Me.numResult2ShareofTaxCredit.Enabled = False
         Me.numResult2ShareofTaxCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -708,8 +708,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResult2ShareofTaxDebit
         '
-        Me.numResult2ShareofTaxDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow_Negative_No_Bracket
-        Me.numResult2ShareofTaxDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberWithDecimal
+        Me.numResult2ShareofTaxDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numResult2ShareofTaxDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numResult2ShareofTaxDebit.DecimalPoint = 7
         Me.numResult2ShareofTaxDebit.Enabled = False
         Me.numResult2ShareofTaxDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -722,8 +722,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResult2ShareofResultCredit
         '
-        Me.numResult2ShareofResultCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow_Negative_No_Bracket
-        Me.numResult2ShareofResultCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberWithDecimal
+        Me.numResult2ShareofResultCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numResult2ShareofResultCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numResult2ShareofResultCredit.DecimalPoint = 7
         Me.numResult2ShareofResultCredit.Enabled = False
         Me.numResult2ShareofResultCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -736,8 +736,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResult2ShareofResultDebit
         '
-        Me.numResult2ShareofResultDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow_Negative_No_Bracket
-        Me.numResult2ShareofResultDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberWithDecimal
+        Me.numResult2ShareofResultDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numResult2ShareofResultDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numResult2ShareofResultDebit.DecimalPoint = 7
         Me.numResult2ShareofResultDebit.Enabled = False
         Me.numResult2ShareofResultDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -768,8 +768,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResult2TotalCredit
         '
-        Me.numResult2TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow_Negative_No_Bracket
-        Me.numResult2TotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberWithDecimal
+        Me.numResult2TotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numResult2TotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numResult2TotalCredit.DecimalPoint = 7
         Me.numResult2TotalCredit.Enabled = False
         Me.numResult2TotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -791,8 +791,8 @@ Partial Class Trx_GoodwillScheduleRemeasurementGainLoss
         '
         'numResult2TotalDebit
         '
-        Me.numResult2TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow_Negative_No_Bracket
-        Me.numResult2TotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberWithDecimal
+        Me.numResult2TotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numResult2TotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numResult2TotalDebit.DecimalPoint = 7
         Me.numResult2TotalDebit.Enabled = False
         Me.numResult2TotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

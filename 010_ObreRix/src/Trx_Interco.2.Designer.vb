@@ -1,5 +1,5 @@
 Partial Class Trx_Interco
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents lblTop As System.Windows.Forms.Label
     Friend WithEvents lblIntercoDesc As System.Windows.Forms.Label

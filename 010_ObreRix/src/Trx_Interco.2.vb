@@ -2,7 +2,7 @@ Imports DrateTix.FMerge_Control
 Imports FMergeBusiness.clsData
 Imports FMergeReport.RptViewer
 Partial Public Class Trx_Interco
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     Public WithEvents chkReclassType As System.Windows.Forms.CheckBox
     Public WithEvents txtRemarks As DrateTix.FMerge_TextBox

@@ -207,7 +207,7 @@ Partial Class Trx_Interco
         Me.cboAggregate.assemblyName = "ObreRix"
         Me.cboAggregate.BackColor = System.Drawing.Color.Transparent
         Me.cboAggregate.ConnectionString = Nothing
-        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.type_String
+        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAggregate.DecimalPoint = 0
         Me.cboAggregate.IncludeField = Nothing
         Me.cboAggregate.IncludeID = False
@@ -216,7 +216,7 @@ Partial Class Trx_Interco
         Me.cboAggregate.MaxLength = Nothing
         Me.cboAggregate.Name = "cboAggregate"
         Me.cboAggregate.OrderBy = Nothing
-        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.type_NormalQuerry
+        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAggregate.ReturnValue = Nothing
         Me.cboAggregate.RowsPerPage = 0
         Me.cboAggregate.SetQuerry = Nothing
@@ -237,7 +237,7 @@ Partial Class Trx_Interco
         '
         'txtAggregate
         '
-        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.type_String
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate.Location = New System.Drawing.Point(174, 49)
         Me.txtAggregate.MaxLength = 100
         Me.txtAggregate.Name = "txtAggregate"
@@ -253,7 +253,7 @@ Partial Class Trx_Interco
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.type_String
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -262,7 +262,7 @@ Partial Class Trx_Interco
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.type_NormalQuerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -289,7 +289,7 @@ Partial Class Trx_Interco
         Me.cboInvestingCo.assemblyName = "ObreRix"
         Me.cboInvestingCo.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestingCo.ConnectionString = Nothing
-        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.type_String
+        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestingCo.DecimalPoint = 0
         Me.cboInvestingCo.IncludeField = Nothing
         Me.cboInvestingCo.IncludeID = False
@@ -298,7 +298,7 @@ Partial Class Trx_Interco
         Me.cboInvestingCo.MaxLength = Nothing
         Me.cboInvestingCo.Name = "cboInvestingCo"
         Me.cboInvestingCo.OrderBy = Nothing
-        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.type_NormalQuerry
+        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCo.ReturnValue = Nothing
         Me.cboInvestingCo.RowsPerPage = 0
         Me.cboInvestingCo.SetQuerry = Nothing
@@ -357,8 +357,8 @@ Partial Class Trx_Interco
         '
         'numPercentage
         '
-        Me.numPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.type_No
-        Me.numPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.type_Decimal
+        Me.numPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numPercentage.DecimalPoint = 12
         Me.numPercentage.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numPercentage.Location = New System.Drawing.Point(135, 120)
@@ -381,7 +381,7 @@ Partial Class Trx_Interco
         '
         'txtIntercoDesc
         '
-        Me.txtIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.type_String
+        Me.txtIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtIntercoDesc.Location = New System.Drawing.Point(135, 46)
         Me.txtIntercoDesc.Name = "txtIntercoDesc"
         Me.txtIntercoDesc.Size = New System.Drawing.Size(280, 20)
@@ -425,7 +425,7 @@ Partial Class Trx_Interco
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.type_String
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemarks.Location = New System.Drawing.Point(126, 129)
         Me.txtRemarks.Multiline = True
@@ -736,7 +736,7 @@ Partial Class Trx_Interco
         Me.cboFilterEntity.assemblyName = "ObreRix"
         Me.cboFilterEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboFilterEntity.ConnectionString = Nothing
-        Me.cboFilterEntity.DataType = DrateTix.FMerge_LookUp.intDataType.type_String
+        Me.cboFilterEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFilterEntity.DecimalPoint = 0
         Me.cboFilterEntity.IncludeField = Nothing
         Me.cboFilterEntity.IncludeID = False
@@ -745,7 +745,7 @@ Partial Class Trx_Interco
         Me.cboFilterEntity.MaxLength = Nothing
         Me.cboFilterEntity.Name = "cboFilterEntity"
         Me.cboFilterEntity.OrderBy = Nothing
-        Me.cboFilterEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.type_NormalQuerry
+        Me.cboFilterEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFilterEntity.ReturnValue = Nothing
         Me.cboFilterEntity.RowsPerPage = 0
         Me.cboFilterEntity.SetQuerry = Nothing
@@ -784,7 +784,7 @@ Partial Class Trx_Interco
         Me.cboSegmentAllocateVariance.assemblyName = ""
         Me.cboSegmentAllocateVariance.BackColor = System.Drawing.Color.Transparent
         Me.cboSegmentAllocateVariance.ConnectionString = Nothing
-        Me.cboSegmentAllocateVariance.DataType = DrateTix.FMerge_LookUp.intDataType.type_String
+        Me.cboSegmentAllocateVariance.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSegmentAllocateVariance.DecimalPoint = 0
         Me.cboSegmentAllocateVariance.Enabled = False
         Me.cboSegmentAllocateVariance.IncludeField = Nothing
@@ -794,7 +794,7 @@ Partial Class Trx_Interco
         Me.cboSegmentAllocateVariance.MaxLength = Nothing
         Me.cboSegmentAllocateVariance.Name = "cboSegmentAllocateVariance"
         Me.cboSegmentAllocateVariance.OrderBy = Nothing
-        Me.cboSegmentAllocateVariance.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.type_NormalQuerry
+        Me.cboSegmentAllocateVariance.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSegmentAllocateVariance.ReturnValue = Nothing
         Me.cboSegmentAllocateVariance.RowsPerPage = 0
         Me.cboSegmentAllocateVariance.SetQuerry = Nothing
@@ -840,8 +840,8 @@ Partial Class Trx_Interco
         '
         'numTracehold
         '
-        Me.numTracehold.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.type_No
-        Me.numTracehold.DataType = DrateTix.FMerge_NumberBox.intDataType.type_Integer
+        Me.numTracehold.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numTracehold.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.numTracehold.DecimalPoint = 0
         Me.numTracehold.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numTracehold.Location = New System.Drawing.Point(539, 95)
@@ -859,7 +859,7 @@ Partial Class Trx_Interco
         Me.cboAllocateSegment.assemblyName = ""
         Me.cboAllocateSegment.BackColor = System.Drawing.Color.Transparent
         Me.cboAllocateSegment.ConnectionString = Nothing
-        Me.cboAllocateSegment.DataType = DrateTix.FMerge_LookUp.intDataType.type_String
+        Me.cboAllocateSegment.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAllocateSegment.DecimalPoint = 0
         Me.cboAllocateSegment.IncludeField = Nothing
         Me.cboAllocateSegment.IncludeID = False
@@ -868,7 +868,7 @@ Partial Class Trx_Interco
         Me.cboAllocateSegment.MaxLength = Nothing
         Me.cboAllocateSegment.Name = "cboAllocateSegment"
         Me.cboAllocateSegment.OrderBy = Nothing
-        Me.cboAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.type_NormalQuerry
+        Me.cboAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAllocateSegment.ReturnValue = Nothing
         Me.cboAllocateSegment.RowsPerPage = 0
         Me.cboAllocateSegment.SetQuerry = Nothing

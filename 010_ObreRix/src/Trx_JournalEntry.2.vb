@@ -7,7 +7,7 @@ Imports Microsoft.ReportingServices.Interfaces
 Imports System.ComponentModel
 Imports System.Threading
 
-Partial Public Class Trx_JournalEntry : Inherits ObreRix.bsForm
+Partial Public Class Trx_JournalEntry : Inherits DrateTix.bsForm
 
     Private pclsJournal As clsJournalEntry
     Private pclsTrxReversalJournalReminder As FMergeBusiness.clsTrxReversalJournalReminder

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_JournalEntry_SaveRecurring
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
@@ -55,7 +55,7 @@ Partial Class Trx_JournalEntry_SaveRecurring
         '
         'txtDescription
         '
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.Char
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(147, 96)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -75,7 +75,7 @@ Partial Class Trx_JournalEntry_SaveRecurring
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.Char
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(147, 56)
         Me.txtCode.MaxLength = 20
         Me.txtCode.Name = "txtCode"

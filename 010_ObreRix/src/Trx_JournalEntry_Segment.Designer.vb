@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_JournalEntry_Segment
-    Inherits ObreRix.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -148,7 +148,7 @@ Partial Class Trx_JournalEntry_Segment
         Me.cboBusiness.assemblyName = Nothing
         Me.cboBusiness.BackColor = System.Drawing.Color.Transparent
         Me.cboBusiness.ConnectionString = Nothing
-        Me.cboBusiness.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboBusiness.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBusiness.DecimalPoint = 0
         Me.cboBusiness.IncludeField = Nothing
         Me.cboBusiness.IncludeID = False
@@ -157,7 +157,7 @@ Partial Class Trx_JournalEntry_Segment
         Me.cboBusiness.MaxLength = Nothing
         Me.cboBusiness.Name = "cboBusiness"
         Me.cboBusiness.OrderBy = Nothing
-        Me.cboBusiness.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboBusiness.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBusiness.ReturnValue = Nothing
         Me.cboBusiness.RowsPerPage = 0
         Me.cboBusiness.SetQuerry = Nothing
@@ -174,7 +174,7 @@ Partial Class Trx_JournalEntry_Segment
         Me.cboLocation.assemblyName = Nothing
         Me.cboLocation.BackColor = System.Drawing.Color.Transparent
         Me.cboLocation.ConnectionString = Nothing
-        Me.cboLocation.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboLocation.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLocation.DecimalPoint = 0
         Me.cboLocation.IncludeField = Nothing
         Me.cboLocation.IncludeID = False
@@ -183,7 +183,7 @@ Partial Class Trx_JournalEntry_Segment
         Me.cboLocation.MaxLength = Nothing
         Me.cboLocation.Name = "cboLocation"
         Me.cboLocation.OrderBy = Nothing
-        Me.cboLocation.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboLocation.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLocation.ReturnValue = Nothing
         Me.cboLocation.RowsPerPage = 0
         Me.cboLocation.SetQuerry = Nothing
@@ -200,7 +200,7 @@ Partial Class Trx_JournalEntry_Segment
         Me.cboAssests.assemblyName = Nothing
         Me.cboAssests.BackColor = System.Drawing.Color.Transparent
         Me.cboAssests.ConnectionString = Nothing
-        Me.cboAssests.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboAssests.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAssests.DecimalPoint = 0
         Me.cboAssests.IncludeField = Nothing
         Me.cboAssests.IncludeID = False
@@ -209,7 +209,7 @@ Partial Class Trx_JournalEntry_Segment
         Me.cboAssests.MaxLength = Nothing
         Me.cboAssests.Name = "cboAssests"
         Me.cboAssests.OrderBy = Nothing
-        Me.cboAssests.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboAssests.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAssests.ReturnValue = Nothing
         Me.cboAssests.RowsPerPage = 0
         Me.cboAssests.SetQuerry = Nothing

@@ -4,7 +4,7 @@ Imports MelbeTor
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_JournalEntry_Template
-    Inherits MelbeTor.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -187,7 +187,7 @@ Partial Class Trx_JournalEntry_Template
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_Normal
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -196,7 +196,7 @@ Partial Class Trx_JournalEntry_Template
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Querry_DetailOnly
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -223,7 +223,7 @@ Partial Class Trx_JournalEntry_Template
         Me.cboInvestingCo.assemblyName = "ObreRix"
         Me.cboInvestingCo.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestingCo.ConnectionString = Nothing
-        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_Normal
+        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestingCo.DecimalPoint = 0
         Me.cboInvestingCo.IncludeField = Nothing
         Me.cboInvestingCo.IncludeID = False
@@ -232,7 +232,7 @@ Partial Class Trx_JournalEntry_Template
         Me.cboInvestingCo.MaxLength = Nothing
         Me.cboInvestingCo.Name = "cboInvestingCo"
         Me.cboInvestingCo.OrderBy = Nothing
-        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Querry_DetailOnly
+        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCo.ReturnValue = Nothing
         Me.cboInvestingCo.RowsPerPage = 0
         Me.cboInvestingCo.SetQuerry = Nothing
@@ -263,7 +263,7 @@ Partial Class Trx_JournalEntry_Template
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Normal
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(174, 50)
         Me.txtCode.MaxLength = 20
         Me.txtCode.Name = "txtCode"
@@ -282,7 +282,7 @@ Partial Class Trx_JournalEntry_Template
         '
         'txtDescription
         '
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Normal
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(174, 74)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -300,7 +300,7 @@ Partial Class Trx_JournalEntry_Template
         '
         'txtAggregate
         '
-        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Normal
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate.Location = New System.Drawing.Point(589, 74)
         Me.txtAggregate.MaxLength = 100
         Me.txtAggregate.Name = "txtAggregate"
@@ -371,7 +371,7 @@ Partial Class Trx_JournalEntry_Template
         '
         'txtDiff
         '
-        Me.txtDiff.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Normal
+        Me.txtDiff.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDiff.Enabled = False
         Me.txtDiff.Location = New System.Drawing.Point(660, 484)
         Me.txtDiff.Name = "txtDiff"
@@ -381,7 +381,7 @@ Partial Class Trx_JournalEntry_Template
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Normal
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(798, 461)
@@ -392,7 +392,7 @@ Partial Class Trx_JournalEntry_Template
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Normal
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(660, 461)
@@ -419,7 +419,7 @@ Partial Class Trx_JournalEntry_Template
         Me.cboAggregate.assemblyName = "ObreRix"
         Me.cboAggregate.BackColor = System.Drawing.Color.Transparent
         Me.cboAggregate.ConnectionString = Nothing
-        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_Normal
+        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAggregate.DecimalPoint = 0
         Me.cboAggregate.IncludeField = Nothing
         Me.cboAggregate.IncludeID = False
@@ -428,7 +428,7 @@ Partial Class Trx_JournalEntry_Template
         Me.cboAggregate.MaxLength = Nothing
         Me.cboAggregate.Name = "cboAggregate"
         Me.cboAggregate.OrderBy = Nothing
-        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Querry_DetailOnly
+        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAggregate.ReturnValue = Nothing
         Me.cboAggregate.RowsPerPage = 0
         Me.cboAggregate.SetQuerry = Nothing
@@ -460,7 +460,7 @@ Partial Class Trx_JournalEntry_Template
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Normal
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemarks.Location = New System.Drawing.Point(92, 461)
         Me.txtRemarks.Multiline = True

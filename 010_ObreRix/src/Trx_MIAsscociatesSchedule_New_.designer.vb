@@ -178,7 +178,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboPercentageShareHolding.assemblyName = "ObreRix"
         Me.cboPercentageShareHolding.BackColor = System.Drawing.Color.Transparent
         Me.cboPercentageShareHolding.ConnectionString = Nothing
-        Me.cboPercentageShareHolding.DataType = DrateTix.FMerge_LookUp.intDataType.STRING
+        Me.cboPercentageShareHolding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPercentageShareHolding.DecimalPoint = 0
         Me.cboPercentageShareHolding.IncludeField = Nothing
         Me.cboPercentageShareHolding.IncludeID = False
@@ -187,7 +187,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboPercentageShareHolding.MaxLength = Nothing
         Me.cboPercentageShareHolding.Name = "cboPercentageShareHolding"
         Me.cboPercentageShareHolding.OrderBy = Nothing
-        Me.cboPercentageShareHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasicQuerry
+        Me.cboPercentageShareHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPercentageShareHolding.ReturnValue = Nothing
         Me.cboPercentageShareHolding.RowsPerPage = 0
         Me.cboPercentageShareHolding.SetQuerry = Nothing
@@ -213,7 +213,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboType.assemblyName = "ObreRix"
         Me.cboType.BackColor = System.Drawing.Color.Transparent
         Me.cboType.ConnectionString = Nothing
-        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.STRING
+        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboType.DecimalPoint = 0
         Me.cboType.IncludeField = Nothing
         Me.cboType.IncludeID = False
@@ -222,7 +222,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboType.MaxLength = Nothing
         Me.cboType.Name = "cboType"
         Me.cboType.OrderBy = Nothing
-        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasicQuerry
+        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboType.ReturnValue = Nothing
         Me.cboType.RowsPerPage = 0
         Me.cboType.SetQuerry = Nothing
@@ -233,7 +233,7 @@ Partial Class Trx_MIAsscociatesSchedule
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.STRING
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Location = New System.Drawing.Point(586, 118)
         Me.txtRemarks.MaxLength = 100
         Me.txtRemarks.Multiline = True
@@ -310,7 +310,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.STRING
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -319,7 +319,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasicQuerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -346,7 +346,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.STRING
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -355,7 +355,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasicQuerry
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -444,7 +444,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboAccount.assemblyName = "ObreRix"
         Me.cboAccount.BackColor = System.Drawing.Color.Transparent
         Me.cboAccount.ConnectionString = Nothing
-        Me.cboAccount.DataType = DrateTix.FMerge_LookUp.intDataType.STRING
+        Me.cboAccount.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAccount.DecimalPoint = 0
         Me.cboAccount.IncludeField = Nothing
         Me.cboAccount.IncludeID = False
@@ -453,7 +453,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboAccount.MaxLength = Nothing
         Me.cboAccount.Name = "cboAccount"
         Me.cboAccount.OrderBy = Nothing
-        Me.cboAccount.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasicQuerry
+        Me.cboAccount.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAccount.ReturnValue = Nothing
         Me.cboAccount.RowsPerPage = 0
         Me.cboAccount.SetQuerry = Nothing
@@ -473,9 +473,9 @@ Partial Class Trx_MIAsscociatesSchedule
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtTotalCredit.BackColor = System.Drawing.Color.White
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.NUMBER
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalCredit.DecimalPoint = 7
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -499,9 +499,9 @@ Partial Class Trx_MIAsscociatesSchedule
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtTotalDebit.BackColor = System.Drawing.Color.White
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.NUMBER
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalDebit.DecimalPoint = 7
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -516,9 +516,9 @@ Partial Class Trx_MIAsscociatesSchedule
         '
         'txtResult
         '
-        Me.txtResult.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtResult.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtResult.BackColor = System.Drawing.Color.White
-        Me.txtResult.DataType = DrateTix.FMerge_NumberBox.intDataType.NUMBER
+        Me.txtResult.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtResult.DecimalPoint = 7
         Me.txtResult.Enabled = False
         Me.txtResult.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -539,7 +539,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboMinorityInterestPL.assemblyName = "ObreRix"
         Me.cboMinorityInterestPL.BackColor = System.Drawing.Color.Transparent
         Me.cboMinorityInterestPL.ConnectionString = Nothing
-        Me.cboMinorityInterestPL.DataType = DrateTix.FMerge_LookUp.intDataType.STRING
+        Me.cboMinorityInterestPL.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMinorityInterestPL.DecimalPoint = 0
         Me.cboMinorityInterestPL.IncludeField = Nothing
         Me.cboMinorityInterestPL.IncludeID = False
@@ -548,7 +548,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboMinorityInterestPL.MaxLength = Nothing
         Me.cboMinorityInterestPL.Name = "cboMinorityInterestPL"
         Me.cboMinorityInterestPL.OrderBy = Nothing
-        Me.cboMinorityInterestPL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasicQuerry
+        Me.cboMinorityInterestPL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMinorityInterestPL.ReturnValue = Nothing
         Me.cboMinorityInterestPL.RowsPerPage = 0
         Me.cboMinorityInterestPL.SetQuerry = Nothing
@@ -568,7 +568,7 @@ Partial Class Trx_MIAsscociatesSchedule
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.STRING
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(586, 96)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -601,7 +601,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboGroup.assemblyName = "ObreRix"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.STRING
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -610,7 +610,7 @@ Partial Class Trx_MIAsscociatesSchedule
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasicQuerry
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing

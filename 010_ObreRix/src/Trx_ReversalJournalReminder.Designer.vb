@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_ReversalJournalReminder
-    Inherits ObreRix.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -142,7 +142,7 @@ Partial Class Trx_ReversalJournalReminder
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.All
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -191,7 +191,7 @@ Partial Class Trx_ReversalJournalReminder
         Me.cboPeriod.assemblyName = Nothing
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.All
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -199,7 +199,7 @@ Partial Class Trx_ReversalJournalReminder
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -275,7 +275,7 @@ Partial Class Trx_ReversalJournalReminder
         Me.cboEntitySec.assemblyName = Nothing
         Me.cboEntitySec.BackColor = System.Drawing.Color.Transparent
         Me.cboEntitySec.ConnectionString = Nothing
-        Me.cboEntitySec.DataType = DrateTix.FMerge_LookUp.intDataType.All
+        Me.cboEntitySec.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntitySec.DecimalPoint = 0
         Me.cboEntitySec.IncludeField = Nothing
         Me.cboEntitySec.IncludeID = False
@@ -296,7 +296,7 @@ Partial Class Trx_ReversalJournalReminder
         '
         'txtAggregate
         '
-        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.issAlphaNumeric
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate.Location = New System.Drawing.Point(741, 75)
         Me.txtAggregate.Name = "txtAggregate"
         Me.txtAggregate.Size = New System.Drawing.Size(42, 20)
@@ -312,7 +312,7 @@ Partial Class Trx_ReversalJournalReminder
         Me.cboAggregate.assemblyName = Nothing
         Me.cboAggregate.BackColor = System.Drawing.Color.Transparent
         Me.cboAggregate.ConnectionString = Nothing
-        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.All
+        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAggregate.DecimalPoint = 0
         Me.cboAggregate.IncludeField = Nothing
         Me.cboAggregate.IncludeID = False
@@ -352,7 +352,7 @@ Partial Class Trx_ReversalJournalReminder
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.All
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -379,7 +379,7 @@ Partial Class Trx_ReversalJournalReminder
         Me.cboInvestCompany.assemblyName = "ObreRix"
         Me.cboInvestCompany.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestCompany.ConnectionString = Nothing
-        Me.cboInvestCompany.DataType = DrateTix.FMerge_LookUp.intDataType.All
+        Me.cboInvestCompany.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestCompany.DecimalPoint = 0
         Me.cboInvestCompany.IncludeField = Nothing
         Me.cboInvestCompany.IncludeID = False
@@ -408,7 +408,7 @@ Partial Class Trx_ReversalJournalReminder
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.issAlphaNumeric
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemarks.Location = New System.Drawing.Point(509, 39)
         Me.txtRemarks.Multiline = True

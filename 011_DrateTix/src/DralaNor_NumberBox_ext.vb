@@ -3,7 +3,7 @@ Imports System.ComponentModel
 ''' User control pairing a text box with a calculator button. Negatives are shown in red brackets
 ''' after validation and turned back into a leading minus on focus.
 ''' </summary>
-Public Class DralaNor_NumberBox_ext
+Public Class FMerge_NumberBox_ext
     Enum intDataType
         [Integer] = 0
         [Decimal] = 1
@@ -152,7 +152,7 @@ Public Class DralaNor_NumberBox_ext
         End With
     End Sub
 
-    Private Sub txtNumber_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtNumber_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtNumber.KeyDown
         If e.KeyCode = Keys.F2 Then
             e.Handled = True
             btnCalculator_Click(Nothing, Nothing)

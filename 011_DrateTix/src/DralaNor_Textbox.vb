@@ -2,8 +2,12 @@ Imports System.ComponentModel
 ''' <summary>
 ''' Text box that selects its text on focus and moves on with Enter.
 ''' </summary>
-Public Class DralaNor_TextBox
+Public Class FMerge_TextBox
     Inherits System.Windows.Forms.TextBox
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
 
 
     Enum intDataType

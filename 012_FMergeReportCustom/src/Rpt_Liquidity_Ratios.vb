@@ -344,8 +344,8 @@ Public Class Rpt_Liquidity_Ratios
         Dim lRDB As RadioButton
         lRDB = CType(sender, RadioButton)
 
-        cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableView
-        cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableView
+        cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
+        cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
 
         If lRDB.Checked = True Then
             ' The label text is passed as the period-type argument to gf_retrieveLookUpPeriod, so

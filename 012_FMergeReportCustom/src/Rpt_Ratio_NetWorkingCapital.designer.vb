@@ -221,7 +221,7 @@ Partial Class Rpt_Ratio_NetWorkingCapital
         Me.cboToPeriod.assemblyName = Nothing
         Me.cboToPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboToPeriod.ConnectionString = Nothing
-        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.varcharString
+        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToPeriod.DecimalPoint = 0
         Me.cboToPeriod.IncludeField = Nothing
         Me.cboToPeriod.IncludeID = False
@@ -229,7 +229,7 @@ Partial Class Rpt_Ratio_NetWorkingCapital
         Me.cboToPeriod.MaxLength = Nothing
         Me.cboToPeriod.Name = "cboToPeriod"
         Me.cboToPeriod.OrderBy = Nothing
-        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Auto
+        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToPeriod.ReturnValue = Nothing
         Me.cboToPeriod.RowsPerPage = CType(0, Short)
         Me.cboToPeriod.SetQuerry = Nothing
@@ -257,7 +257,7 @@ Partial Class Rpt_Ratio_NetWorkingCapital
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.varcharString
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -265,7 +265,7 @@ Partial Class Rpt_Ratio_NetWorkingCapital
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Auto
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = CType(0, Short)
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -362,7 +362,7 @@ Partial Class Rpt_Ratio_NetWorkingCapital
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.varcharString
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -370,7 +370,7 @@ Partial Class Rpt_Ratio_NetWorkingCapital
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLStored
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = CType(0, Short)
         Me.cboEntity.SetQuerry = Nothing
@@ -387,7 +387,7 @@ Partial Class Rpt_Ratio_NetWorkingCapital
         Me.cboLevel.assemblyName = Nothing
         Me.cboLevel.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel.ConnectionString = Nothing
-        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.varcharString
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel.DecimalPoint = 0
         Me.cboLevel.IncludeField = Nothing
         Me.cboLevel.IncludeID = False
@@ -395,7 +395,7 @@ Partial Class Rpt_Ratio_NetWorkingCapital
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLStored
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = CType(0, Short)
         Me.cboLevel.SetQuerry = Nothing
@@ -425,7 +425,7 @@ Partial Class Rpt_Ratio_NetWorkingCapital
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.varcharString
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -433,7 +433,7 @@ Partial Class Rpt_Ratio_NetWorkingCapital
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLStored
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = CType(0, Short)
         Me.cboGroup.SetQuerry = Nothing

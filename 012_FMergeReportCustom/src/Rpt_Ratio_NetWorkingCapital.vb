@@ -182,8 +182,8 @@ Public Class Rpt_Ratio_NetWorkingCapital
         rd = sender
         ' This runs on every CheckedChanged, including when this option is being unchecked. Both
         ' period lookups are therefore reset to Auto before any other option loads its list.
-        cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Auto
-        cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Auto
+        cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
+        cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         If rd.Checked = True Then
             lblFromPeriod.Text = FMergeBusiness.clsData.TransactionYearType
             ' The To label briefly holds the max period so it can serve as the lookup key. Its

@@ -668,7 +668,7 @@ Partial Class W_CustomReport_List
         '
         'txtReportCode
         '
-        Me.txtReportCode.DataType = DrateTix.FMerge_TextBox.intDataType.Regular
+        Me.txtReportCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtReportCode.Location = New System.Drawing.Point(158, 62)
         Me.txtReportCode.MaxLength = 8
         Me.txtReportCode.Name = "txtReportCode"
@@ -684,7 +684,7 @@ Partial Class W_CustomReport_List
         Me.cboReportType.assemblyName = "ObreRix"
         Me.cboReportType.BackColor = System.Drawing.Color.Transparent
         Me.cboReportType.ConnectionString = Nothing
-        Me.cboReportType.DataType = DrateTix.FMerge_LookUp.intDataType.Regular
+        Me.cboReportType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReportType.DecimalPoint = 0
         Me.cboReportType.IncludeField = Nothing
         Me.cboReportType.IncludeID = False
@@ -693,7 +693,7 @@ Partial Class W_CustomReport_List
         Me.cboReportType.MaxLength = Nothing
         Me.cboReportType.Name = "cboReportType"
         Me.cboReportType.OrderBy = Nothing
-        Me.cboReportType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TDS
+        Me.cboReportType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReportType.ReturnValue = Nothing
         Me.cboReportType.RowsPerPage = 0
         Me.cboReportType.SetQuerry = Nothing
@@ -722,7 +722,7 @@ Partial Class W_CustomReport_List
         '
         'txtReportName
         '
-        Me.txtReportName.DataType = DrateTix.FMerge_TextBox.intDataType.Regular
+        Me.txtReportName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtReportName.Location = New System.Drawing.Point(158, 88)
         Me.txtReportName.MaxLength = 100
         Me.txtReportName.Multiline = True
@@ -740,7 +740,7 @@ Partial Class W_CustomReport_List
         Me.cboReportGroup.assemblyName = "ObreRix"
         Me.cboReportGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboReportGroup.ConnectionString = Nothing
-        Me.cboReportGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Regular
+        Me.cboReportGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReportGroup.DecimalPoint = 0
         Me.cboReportGroup.IncludeField = Nothing
         Me.cboReportGroup.IncludeID = False
@@ -749,7 +749,7 @@ Partial Class W_CustomReport_List
         Me.cboReportGroup.MaxLength = Nothing
         Me.cboReportGroup.Name = "cboReportGroup"
         Me.cboReportGroup.OrderBy = Nothing
-        Me.cboReportGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TDS
+        Me.cboReportGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReportGroup.ReturnValue = Nothing
         Me.cboReportGroup.RowsPerPage = 0
         Me.cboReportGroup.SetQuerry = Nothing

@@ -960,7 +960,7 @@ Partial Class W_CustomReport_Segmentation
         '
         'txtReportCode
         '
-        Me.txtReportCode.DataType = DrateTix.FMerge_TextBox.intDataType.IsNothing
+        Me.txtReportCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtReportCode.Location = New System.Drawing.Point(158, 37)
         Me.txtReportCode.MaxLength = 8
         Me.txtReportCode.Name = "txtReportCode"
@@ -979,7 +979,7 @@ Partial Class W_CustomReport_Segmentation
         '
         'txtReportName
         '
-        Me.txtReportName.DataType = DrateTix.FMerge_TextBox.intDataType.IsNothing
+        Me.txtReportName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtReportName.Location = New System.Drawing.Point(158, 63)
         Me.txtReportName.MaxLength = 100
         Me.txtReportName.Multiline = True

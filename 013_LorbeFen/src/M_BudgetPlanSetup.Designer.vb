@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class M_BudgetPlanSetup
-    Inherits LorbeFen.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -127,7 +127,7 @@ Partial Public Class M_BudgetPlanSetup
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDescription.Location = New System.Drawing.Point(146, 114)
         Me.txtDescription.MaxLength = 100
@@ -139,7 +139,7 @@ Partial Public Class M_BudgetPlanSetup
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCode.Location = New System.Drawing.Point(146, 81)
         Me.txtCode.MaxLength = 10

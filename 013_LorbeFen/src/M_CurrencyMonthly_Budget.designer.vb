@@ -80,7 +80,7 @@ Partial Class M_CurrencyMonthly_Budget
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.stTypeNormal
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -89,7 +89,7 @@ Partial Class M_CurrencyMonthly_Budget
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.CBO
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing

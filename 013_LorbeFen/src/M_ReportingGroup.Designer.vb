@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_ReportingGroup
-    Inherits LorbeFen.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -153,7 +153,7 @@ Partial Class M_ReportingGroup
         'txtReportingGroupCode
         '
         Me.txtReportingGroupCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtReportingGroupCode.DataType = DrateTix.FMerge_TextBox.intDataType.gp_chrString
+        Me.txtReportingGroupCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtReportingGroupCode.Location = New System.Drawing.Point(185, 62)
         Me.txtReportingGroupCode.MaxLength = 8
         Me.txtReportingGroupCode.Name = "txtReportingGroupCode"
@@ -174,7 +174,7 @@ Partial Class M_ReportingGroup
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.gp_chrString
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(185, 96)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

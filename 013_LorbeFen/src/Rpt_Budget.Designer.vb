@@ -297,7 +297,7 @@ Partial Class Rpt_Budget
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.TypeString
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -306,7 +306,7 @@ Partial Class Rpt_Budget
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TypeInventory
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -323,7 +323,7 @@ Partial Class Rpt_Budget
         Me.cboLevel.assemblyName = Nothing
         Me.cboLevel.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel.ConnectionString = Nothing
-        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.TypeString
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel.DecimalPoint = 0
         Me.cboLevel.IncludeField = Nothing
         Me.cboLevel.IncludeID = False
@@ -332,7 +332,7 @@ Partial Class Rpt_Budget
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TypeInventory
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing
@@ -360,7 +360,7 @@ Partial Class Rpt_Budget
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.TypeString
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -369,7 +369,7 @@ Partial Class Rpt_Budget
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TypeInventory
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -436,7 +436,7 @@ Partial Class Rpt_Budget
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.TypeString
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -445,7 +445,7 @@ Partial Class Rpt_Budget
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TypeView
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -485,7 +485,7 @@ Partial Class Rpt_Budget
         Me.cboPlan.assemblyName = Nothing
         Me.cboPlan.BackColor = System.Drawing.Color.Transparent
         Me.cboPlan.ConnectionString = Nothing
-        Me.cboPlan.DataType = DrateTix.FMerge_LookUp.intDataType.TypeString
+        Me.cboPlan.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPlan.DecimalPoint = 0
         Me.cboPlan.IncludeField = Nothing
         Me.cboPlan.IncludeID = False
@@ -494,7 +494,7 @@ Partial Class Rpt_Budget
         Me.cboPlan.MaxLength = Nothing
         Me.cboPlan.Name = "cboPlan"
         Me.cboPlan.OrderBy = Nothing
-        Me.cboPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TypeInventory
+        Me.cboPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPlan.ReturnValue = Nothing
         Me.cboPlan.RowsPerPage = 0
         Me.cboPlan.SetQuerry = Nothing
@@ -648,7 +648,7 @@ Partial Class Rpt_Budget
         Me.cboAdjustmentGroup.assemblyName = Nothing
         Me.cboAdjustmentGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboAdjustmentGroup.ConnectionString = Nothing
-        Me.cboAdjustmentGroup.DataType = DrateTix.FMerge_LookUp.intDataType.TypeString
+        Me.cboAdjustmentGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAdjustmentGroup.DecimalPoint = 0
         Me.cboAdjustmentGroup.IncludeField = Nothing
         Me.cboAdjustmentGroup.IncludeID = False
@@ -657,7 +657,7 @@ Partial Class Rpt_Budget
         Me.cboAdjustmentGroup.MaxLength = Nothing
         Me.cboAdjustmentGroup.Name = "cboAdjustmentGroup"
         Me.cboAdjustmentGroup.OrderBy = Nothing
-        Me.cboAdjustmentGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TypeInventory
+        Me.cboAdjustmentGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAdjustmentGroup.ReturnValue = Nothing
         Me.cboAdjustmentGroup.RowsPerPage = 0
         Me.cboAdjustmentGroup.SetQuerry = Nothing
@@ -711,7 +711,7 @@ Partial Class Rpt_Budget
         Me.cboView.assemblyName = Nothing
         Me.cboView.BackColor = System.Drawing.Color.Transparent
         Me.cboView.ConnectionString = Nothing
-        Me.cboView.DataType = DrateTix.FMerge_LookUp.intDataType.TypeString
+        Me.cboView.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboView.DecimalPoint = 0
         Me.cboView.IncludeField = Nothing
         Me.cboView.IncludeID = False
@@ -720,7 +720,7 @@ Partial Class Rpt_Budget
         Me.cboView.MaxLength = Nothing
         Me.cboView.Name = "cboView"
         Me.cboView.OrderBy = Nothing
-        Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TypeInventory
+        Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboView.ReturnValue = Nothing
         Me.cboView.RowsPerPage = 0
         Me.cboView.SetQuerry = Nothing

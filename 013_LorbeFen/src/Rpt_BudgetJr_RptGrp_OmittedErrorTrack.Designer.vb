@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_BudgetJr_RptGrp_OmittedErrorTrack
-    Inherits LorbeFen.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -19,12 +19,12 @@ Partial Class Rpt_BudgetJr_RptGrp_OmittedErrorTrack
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.cboGroup = New DrateTix.DralaNor_LookUp()
+        Me.cboGroup = New DrateTix.FMerge_LookUp()
         Me.lblGroup = New System.Windows.Forms.Label()
         Me.lblFromPeriod = New System.Windows.Forms.Label()
         Me.lblSelectPeriod = New System.Windows.Forms.Label()
-        Me.cboFromPeriod = New DrateTix.DralaNor_LookUp()
-        Me.chkSaveUponClosing = New DralaNorControl.DralaNor_CheckBoxThm()
+        Me.cboFromPeriod = New DrateTix.FMerge_LookUp()
+        Me.chkSaveUponClosing = New DralaNorControl.FMerge_CheckBoxThm()
         Me.lblFilterOptionLine = New System.Windows.Forms.Label()
         Me.chkMultiplePeriod = New System.Windows.Forms.CheckBox()
         Me.bpnlBsForm.SuspendLayout()
@@ -68,7 +68,7 @@ Partial Class Rpt_BudgetJr_RptGrp_OmittedErrorTrack
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.DralaNor_LookUp.intDataType.String
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -77,7 +77,7 @@ Partial Class Rpt_BudgetJr_RptGrp_OmittedErrorTrack
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.BusinessEngine_SetQuerry
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -128,7 +128,7 @@ Partial Class Rpt_BudgetJr_RptGrp_OmittedErrorTrack
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.String
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -137,7 +137,7 @@ Partial Class Rpt_BudgetJr_RptGrp_OmittedErrorTrack
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.LookupTable
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -150,7 +150,7 @@ Partial Class Rpt_BudgetJr_RptGrp_OmittedErrorTrack
         '
         Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
         Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
-        Me.chkSaveUponClosing.CheckAlign = DralaNorControl.DralaNor_CheckBoxThm.Align.MiddleLeft
+        Me.chkSaveUponClosing.CheckAlign = DralaNorControl.FMerge_CheckBoxThm.Align.MiddleLeft
         Me.chkSaveUponClosing.Checked = False
         Me.chkSaveUponClosing.GradientMode = DralaNorControl.LinearGradientMode.Horizontal
         Me.chkSaveUponClosing.LabelText = "[Check Box Description]"
@@ -195,12 +195,12 @@ Partial Class Rpt_BudgetJr_RptGrp_OmittedErrorTrack
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents cboGroup As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboGroup As DrateTix.FMerge_LookUp
     Friend WithEvents lblGroup As System.Windows.Forms.Label
     Friend WithEvents lblFromPeriod As System.Windows.Forms.Label
     Friend WithEvents lblSelectPeriod As System.Windows.Forms.Label
-    Friend WithEvents cboFromPeriod As DrateTix.DralaNor_LookUp
-    Public WithEvents chkSaveUponClosing As DralaNorControl.DralaNor_CheckBoxThm
+    Friend WithEvents cboFromPeriod As DrateTix.FMerge_LookUp
+    Public WithEvents chkSaveUponClosing As DralaNorControl.FMerge_CheckBoxThm
     Friend WithEvents lblFilterOptionLine As System.Windows.Forms.Label
     Friend WithEvents chkMultiplePeriod As System.Windows.Forms.CheckBox
 

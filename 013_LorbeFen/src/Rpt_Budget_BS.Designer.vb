@@ -219,7 +219,7 @@ Partial Class Rpt_Budget_BS
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -228,7 +228,7 @@ Partial Class Rpt_Budget_BS
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Local
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -258,7 +258,7 @@ Partial Class Rpt_Budget_BS
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -267,7 +267,7 @@ Partial Class Rpt_Budget_BS
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -284,7 +284,7 @@ Partial Class Rpt_Budget_BS
         Me.cboLevel.assemblyName = Nothing
         Me.cboLevel.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel.ConnectionString = Nothing
-        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel.DecimalPoint = 0
         Me.cboLevel.IncludeField = Nothing
         Me.cboLevel.IncludeID = False
@@ -293,7 +293,7 @@ Partial Class Rpt_Budget_BS
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing
@@ -321,7 +321,7 @@ Partial Class Rpt_Budget_BS
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -330,7 +330,7 @@ Partial Class Rpt_Budget_BS
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -492,10 +492,10 @@ Partial Class Rpt_Budget_BS
         Me.Fmerge_DropDownPanel.PanelBorderColor = System.Drawing.Color.Transparent
         Me.Fmerge_DropDownPanel.PanelGradientType = DrateTix.Fmerge_DropDownPanel.eGradientType.None
         Me.Fmerge_DropDownPanel.PanelSize = New System.Drawing.Size(230, 125)
-        Me.Fmerge_DropDownPanel.PushPinState = DrateTix.Fmerge_DropDownPanel.ePushPinState.On
+        Me.Fmerge_DropDownPanel.PushPinState = DrateTix.Fmerge_DropDownPanel.ePushPinState.Pushed
         Me.Fmerge_DropDownPanel.ShowPushPin = False
         Me.Fmerge_DropDownPanel.Size = New System.Drawing.Size(230, 146)
-        Me.Fmerge_DropDownPanel.StartUpState = DrateTix.Fmerge_DropDownPanel.eStartUpState.MouseEnter
+        Me.Fmerge_DropDownPanel.StartUpState = DrateTix.Fmerge_DropDownPanel.eStartUpState.Close
         Me.Fmerge_DropDownPanel.TabIndex = 28
         Me.Fmerge_DropDownPanel.Text = "More options"
         Me.Fmerge_DropDownPanel.TextBoxBackColorA = System.Drawing.Color.Transparent
@@ -553,7 +553,7 @@ Partial Class Rpt_Budget_BS
         Me.cboPlan.assemblyName = Nothing
         Me.cboPlan.BackColor = System.Drawing.Color.Transparent
         Me.cboPlan.ConnectionString = Nothing
-        Me.cboPlan.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboPlan.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPlan.DecimalPoint = 0
         Me.cboPlan.IncludeField = Nothing
         Me.cboPlan.IncludeID = False
@@ -562,7 +562,7 @@ Partial Class Rpt_Budget_BS
         Me.cboPlan.MaxLength = Nothing
         Me.cboPlan.Name = "cboPlan"
         Me.cboPlan.OrderBy = Nothing
-        Me.cboPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPlan.ReturnValue = Nothing
         Me.cboPlan.RowsPerPage = 0
         Me.cboPlan.SetQuerry = Nothing
@@ -586,7 +586,7 @@ Partial Class Rpt_Budget_BS
         '
         Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
         Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
-        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.Bottom
+        Me.chkSaveUponClosing.CheckAlign = FMergeControl.FMerge_CheckBoxThm.Align.BottomCenter
         Me.chkSaveUponClosing.Checked = False
         Me.chkSaveUponClosing.GradientMode = FMergeControl.LinearGradientMode.Horizontal
         Me.chkSaveUponClosing.LabelText = "[Check Box Description]"
@@ -604,7 +604,7 @@ Partial Class Rpt_Budget_BS
         Me.cboAdjustmentGroup.assemblyName = Nothing
         Me.cboAdjustmentGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboAdjustmentGroup.ConnectionString = Nothing
-        Me.cboAdjustmentGroup.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboAdjustmentGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAdjustmentGroup.DecimalPoint = 0
         Me.cboAdjustmentGroup.IncludeField = Nothing
         Me.cboAdjustmentGroup.IncludeID = False
@@ -613,7 +613,7 @@ Partial Class Rpt_Budget_BS
         Me.cboAdjustmentGroup.MaxLength = Nothing
         Me.cboAdjustmentGroup.Name = "cboAdjustmentGroup"
         Me.cboAdjustmentGroup.OrderBy = Nothing
-        Me.cboAdjustmentGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboAdjustmentGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAdjustmentGroup.ReturnValue = Nothing
         Me.cboAdjustmentGroup.RowsPerPage = 0
         Me.cboAdjustmentGroup.SetQuerry = Nothing
@@ -667,7 +667,7 @@ Partial Class Rpt_Budget_BS
         Me.cboView.assemblyName = Nothing
         Me.cboView.BackColor = System.Drawing.Color.Transparent
         Me.cboView.ConnectionString = Nothing
-        Me.cboView.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboView.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboView.DecimalPoint = 0
         Me.cboView.IncludeField = Nothing
         Me.cboView.IncludeID = False
@@ -676,7 +676,7 @@ Partial Class Rpt_Budget_BS
         Me.cboView.MaxLength = Nothing
         Me.cboView.Name = "cboView"
         Me.cboView.OrderBy = Nothing
-        Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboView.ReturnValue = Nothing
         Me.cboView.RowsPerPage = 0
         Me.cboView.SetQuerry = Nothing

@@ -389,7 +389,7 @@ Public Class Rpt_Budget_BS
         ' Attached to two buttons. The first test checks both buttons instead of the sender, so it
         ' gives the same result whichever one raised the event.
         Dim rd As RadioButton = sender
-        cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Local
+        cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
 
         ' Year-to-date and multi-period block only previous month. Prior year and percentage stay
         ' enabled but unticked.

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_Budget_BSYearRange
-    Inherits LorbeFen.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -167,7 +167,7 @@ Partial Class Rpt_Budget_BSYearRange
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -193,7 +193,7 @@ Partial Class Rpt_Budget_BSYearRange
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing
@@ -230,7 +230,7 @@ Partial Class Rpt_Budget_BSYearRange
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -351,7 +351,7 @@ Partial Class Rpt_Budget_BSYearRange
         Me.Fmerge_DropDownPanel.BackgroundImage = False
         Me.Fmerge_DropDownPanel.BackgroundImageLayout = False
         Me.Fmerge_DropDownPanel.BorderStyle = False
-        Me.Fmerge_DropDownPanel.ButtonShape = DrateTix.Fmerge_DropDownPanel.eButtonShape.Rounded
+        Me.Fmerge_DropDownPanel.ButtonShape = DrateTix.Fmerge_DropDownPanel.eButtonShape.RoundedRectangle
         Me.Fmerge_DropDownPanel.Controls.Add(Me.chkPreviousM)
         Me.Fmerge_DropDownPanel.Controls.Add(Me.chkPercentage)
         Me.Fmerge_DropDownPanel.Controls.Add(Me.chkPriorYear)
@@ -370,10 +370,10 @@ Partial Class Rpt_Budget_BSYearRange
         Me.Fmerge_DropDownPanel.PanelBorderColor = System.Drawing.Color.Transparent
         Me.Fmerge_DropDownPanel.PanelGradientType = DrateTix.Fmerge_DropDownPanel.eGradientType.None
         Me.Fmerge_DropDownPanel.PanelSize = New System.Drawing.Size(230, 125)
-        Me.Fmerge_DropDownPanel.PushPinState = DrateTix.Fmerge_DropDownPanel.ePushPinState.Horizontal
+        Me.Fmerge_DropDownPanel.PushPinState = DrateTix.Fmerge_DropDownPanel.ePushPinState.UnPin
         Me.Fmerge_DropDownPanel.ShowPushPin = False
         Me.Fmerge_DropDownPanel.Size = New System.Drawing.Size(230, 146)
-        Me.Fmerge_DropDownPanel.StartUpState = DrateTix.Fmerge_DropDownPanel.eStartUpState.IsClose
+        Me.Fmerge_DropDownPanel.StartUpState = DrateTix.Fmerge_DropDownPanel.eStartUpState.Close
         Me.Fmerge_DropDownPanel.TabIndex = 28
         Me.Fmerge_DropDownPanel.Text = "More options"
         Me.Fmerge_DropDownPanel.TextBoxBackColorA = System.Drawing.Color.Transparent
@@ -440,7 +440,7 @@ Partial Class Rpt_Budget_BSYearRange
         Me.cboPlan.MaxLength = Nothing
         Me.cboPlan.Name = "cboPlan"
         Me.cboPlan.OrderBy = Nothing
-        Me.cboPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPlan.ReturnValue = Nothing
         Me.cboPlan.RowsPerPage = 0
         Me.cboPlan.SetQuerry = Nothing
@@ -491,7 +491,7 @@ Partial Class Rpt_Budget_BSYearRange
         Me.cboAdjustmentGroup.MaxLength = Nothing
         Me.cboAdjustmentGroup.Name = "cboAdjustmentGroup"
         Me.cboAdjustmentGroup.OrderBy = Nothing
-        Me.cboAdjustmentGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboAdjustmentGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAdjustmentGroup.ReturnValue = Nothing
         Me.cboAdjustmentGroup.RowsPerPage = 0
         Me.cboAdjustmentGroup.SetQuerry = Nothing
@@ -541,7 +541,7 @@ Partial Class Rpt_Budget_BSYearRange
         Me.cboReportingPeriodLatestYr.MaxLength = Nothing
         Me.cboReportingPeriodLatestYr.Name = "cboReportingPeriodLatestYr"
         Me.cboReportingPeriodLatestYr.OrderBy = Nothing
-        Me.cboReportingPeriodLatestYr.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboReportingPeriodLatestYr.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReportingPeriodLatestYr.ReturnValue = Nothing
         Me.cboReportingPeriodLatestYr.RowsPerPage = 0
         Me.cboReportingPeriodLatestYr.SetQuerry = Nothing
@@ -578,7 +578,7 @@ Partial Class Rpt_Budget_BSYearRange
         Me.cboReportingPeriod.MaxLength = Nothing
         Me.cboReportingPeriod.Name = "cboReportingPeriod"
         Me.cboReportingPeriod.OrderBy = Nothing
-        Me.cboReportingPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboReportingPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReportingPeriod.ReturnValue = Nothing
         Me.cboReportingPeriod.RowsPerPage = 0
         Me.cboReportingPeriod.SetQuerry = Nothing
@@ -615,7 +615,7 @@ Partial Class Rpt_Budget_BSYearRange
         Me.cboToYear.MaxLength = Nothing
         Me.cboToYear.Name = "cboToYear"
         Me.cboToYear.OrderBy = Nothing
-        Me.cboToYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboToYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToYear.ReturnValue = Nothing
         Me.cboToYear.RowsPerPage = 0
         Me.cboToYear.SetQuerry = Nothing
@@ -652,7 +652,7 @@ Partial Class Rpt_Budget_BSYearRange
         Me.cboFromYear.MaxLength = Nothing
         Me.cboFromYear.Name = "cboFromYear"
         Me.cboFromYear.OrderBy = Nothing
-        Me.cboFromYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboFromYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromYear.ReturnValue = Nothing
         Me.cboFromYear.RowsPerPage = 0
         Me.cboFromYear.SetQuerry = Nothing
@@ -715,7 +715,7 @@ Partial Class Rpt_Budget_BSYearRange
         Me.cboView.MaxLength = Nothing
         Me.cboView.Name = "cboView"
         Me.cboView.OrderBy = Nothing
-        Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboView.ReturnValue = Nothing
         Me.cboView.RowsPerPage = 0
         Me.cboView.SetQuerry = Nothing

@@ -235,7 +235,7 @@ Partial Class Rpt_Budget_CompareTB
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Character
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -244,7 +244,7 @@ Partial Class Rpt_Budget_CompareTB
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Defined
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -261,7 +261,7 @@ Partial Class Rpt_Budget_CompareTB
         Me.cboLevel.assemblyName = Nothing
         Me.cboLevel.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel.ConnectionString = Nothing
-        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.Character
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel.DecimalPoint = 0
         Me.cboLevel.IncludeField = Nothing
         Me.cboLevel.IncludeID = False
@@ -270,7 +270,7 @@ Partial Class Rpt_Budget_CompareTB
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Defined
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing
@@ -298,7 +298,7 @@ Partial Class Rpt_Budget_CompareTB
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Character
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -307,7 +307,7 @@ Partial Class Rpt_Budget_CompareTB
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Defined
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -375,7 +375,7 @@ Partial Class Rpt_Budget_CompareTB
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Character
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -384,7 +384,7 @@ Partial Class Rpt_Budget_CompareTB
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.General
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -424,7 +424,7 @@ Partial Class Rpt_Budget_CompareTB
         Me.cboPlanFrom.assemblyName = Nothing
         Me.cboPlanFrom.BackColor = System.Drawing.Color.Transparent
         Me.cboPlanFrom.ConnectionString = Nothing
-        Me.cboPlanFrom.DataType = DrateTix.FMerge_LookUp.intDataType.Character
+        Me.cboPlanFrom.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPlanFrom.DecimalPoint = 0
         Me.cboPlanFrom.IncludeField = Nothing
         Me.cboPlanFrom.IncludeID = False
@@ -433,7 +433,7 @@ Partial Class Rpt_Budget_CompareTB
         Me.cboPlanFrom.MaxLength = Nothing
         Me.cboPlanFrom.Name = "cboPlanFrom"
         Me.cboPlanFrom.OrderBy = Nothing
-        Me.cboPlanFrom.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Defined
+        Me.cboPlanFrom.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPlanFrom.ReturnValue = Nothing
         Me.cboPlanFrom.RowsPerPage = 0
         Me.cboPlanFrom.SetQuerry = Nothing
@@ -461,7 +461,7 @@ Partial Class Rpt_Budget_CompareTB
         Me.cboPlanTo.assemblyName = Nothing
         Me.cboPlanTo.BackColor = System.Drawing.Color.Transparent
         Me.cboPlanTo.ConnectionString = Nothing
-        Me.cboPlanTo.DataType = DrateTix.FMerge_LookUp.intDataType.Character
+        Me.cboPlanTo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPlanTo.DecimalPoint = 0
         Me.cboPlanTo.IncludeField = Nothing
         Me.cboPlanTo.IncludeID = False
@@ -470,7 +470,7 @@ Partial Class Rpt_Budget_CompareTB
         Me.cboPlanTo.MaxLength = Nothing
         Me.cboPlanTo.Name = "cboPlanTo"
         Me.cboPlanTo.OrderBy = Nothing
-        Me.cboPlanTo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Defined
+        Me.cboPlanTo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPlanTo.ReturnValue = Nothing
         Me.cboPlanTo.RowsPerPage = 0
         Me.cboPlanTo.SetQuerry = Nothing

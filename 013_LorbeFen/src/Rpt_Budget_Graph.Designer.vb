@@ -164,7 +164,7 @@ Partial Class Rpt_Budget_Graph
         'txtFilterOption
         '
         Me.txtFilterOption.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtFilterOption.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtFilterOption.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtFilterOption.DecimalPoint = 0
         Me.txtFilterOption.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtFilterOption.Location = New System.Drawing.Point(138, 292)

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_BatchCopy_Budget
-    Inherits LorbeFen.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -110,7 +110,7 @@ Partial Class Trx_BatchCopy_Budget
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.text
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -118,7 +118,7 @@ Partial Class Trx_BatchCopy_Budget
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SetQuerry
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -154,7 +154,7 @@ Partial Class Trx_BatchCopy_Budget
         Me.cboFromPlan.assemblyName = "LorbeFen"
         Me.cboFromPlan.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPlan.ConnectionString = Nothing
-        Me.cboFromPlan.DataType = DrateTix.FMerge_LookUp.intDataType.text
+        Me.cboFromPlan.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPlan.DecimalPoint = 0
         Me.cboFromPlan.IncludeField = Nothing
         Me.cboFromPlan.IncludeID = False
@@ -162,7 +162,7 @@ Partial Class Trx_BatchCopy_Budget
         Me.cboFromPlan.MaxLength = Nothing
         Me.cboFromPlan.Name = "cboFromPlan"
         Me.cboFromPlan.OrderBy = Nothing
-        Me.cboFromPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Select]
+        Me.cboFromPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboFromPlan.ReturnValue = Nothing
         Me.cboFromPlan.RowsPerPage = 0
         Me.cboFromPlan.SetQuerry = Nothing
@@ -201,7 +201,7 @@ Partial Class Trx_BatchCopy_Budget
         Me.cboFromEntity.assemblyName = Nothing
         Me.cboFromEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboFromEntity.ConnectionString = Nothing
-        Me.cboFromEntity.DataType = DrateTix.FMerge_LookUp.intDataType.text
+        Me.cboFromEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromEntity.DecimalPoint = 0
         Me.cboFromEntity.IncludeField = Nothing
         Me.cboFromEntity.IncludeID = False
@@ -209,7 +209,7 @@ Partial Class Trx_BatchCopy_Budget
         Me.cboFromEntity.MaxLength = Nothing
         Me.cboFromEntity.Name = "cboFromEntity"
         Me.cboFromEntity.OrderBy = Nothing
-        Me.cboFromEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Select]
+        Me.cboFromEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboFromEntity.ReturnValue = Nothing
         Me.cboFromEntity.RowsPerPage = 0
         Me.cboFromEntity.SetQuerry = Nothing
@@ -226,7 +226,7 @@ Partial Class Trx_BatchCopy_Budget
         Me.cboToPeriod.assemblyName = Nothing
         Me.cboToPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboToPeriod.ConnectionString = Nothing
-        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.text
+        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToPeriod.DecimalPoint = 0
         Me.cboToPeriod.IncludeField = Nothing
         Me.cboToPeriod.IncludeID = False
@@ -234,7 +234,7 @@ Partial Class Trx_BatchCopy_Budget
         Me.cboToPeriod.MaxLength = Nothing
         Me.cboToPeriod.Name = "cboToPeriod"
         Me.cboToPeriod.OrderBy = Nothing
-        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SetQuerry
+        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToPeriod.ReturnValue = Nothing
         Me.cboToPeriod.RowsPerPage = 0
         Me.cboToPeriod.SetQuerry = Nothing
@@ -262,7 +262,7 @@ Partial Class Trx_BatchCopy_Budget
         Me.cboToPlan.assemblyName = "LorbeFen"
         Me.cboToPlan.BackColor = System.Drawing.Color.Transparent
         Me.cboToPlan.ConnectionString = Nothing
-        Me.cboToPlan.DataType = DrateTix.FMerge_LookUp.intDataType.text
+        Me.cboToPlan.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToPlan.DecimalPoint = 0
         Me.cboToPlan.IncludeField = Nothing
         Me.cboToPlan.IncludeID = False
@@ -270,7 +270,7 @@ Partial Class Trx_BatchCopy_Budget
         Me.cboToPlan.MaxLength = Nothing
         Me.cboToPlan.Name = "cboToPlan"
         Me.cboToPlan.OrderBy = Nothing
-        Me.cboToPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Select]
+        Me.cboToPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboToPlan.ReturnValue = Nothing
         Me.cboToPlan.RowsPerPage = 0
         Me.cboToPlan.SetQuerry = Nothing
@@ -309,7 +309,7 @@ Partial Class Trx_BatchCopy_Budget
         Me.cboToEntity.assemblyName = Nothing
         Me.cboToEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboToEntity.ConnectionString = Nothing
-        Me.cboToEntity.DataType = DrateTix.FMerge_LookUp.intDataType.text
+        Me.cboToEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToEntity.DecimalPoint = 0
         Me.cboToEntity.IncludeField = Nothing
         Me.cboToEntity.IncludeID = False
@@ -317,7 +317,7 @@ Partial Class Trx_BatchCopy_Budget
         Me.cboToEntity.MaxLength = Nothing
         Me.cboToEntity.Name = "cboToEntity"
         Me.cboToEntity.OrderBy = Nothing
-        Me.cboToEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Select]
+        Me.cboToEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboToEntity.ReturnValue = Nothing
         Me.cboToEntity.RowsPerPage = 0
         Me.cboToEntity.SetQuerry = Nothing

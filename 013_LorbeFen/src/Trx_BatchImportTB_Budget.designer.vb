@@ -245,7 +245,7 @@ Partial Class Trx_BatchImportTB_Budget
         Me.cboPlan.assemblyName = "LorbeFen"
         Me.cboPlan.BackColor = System.Drawing.Color.Transparent
         Me.cboPlan.ConnectionString = Nothing
-        Me.cboPlan.DataType = DrateTix.FMerge_LookUp.intDataType.STRING
+        Me.cboPlan.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPlan.DecimalPoint = 0
         Me.cboPlan.IncludeField = Nothing
         Me.cboPlan.IncludeID = False
@@ -254,7 +254,7 @@ Partial Class Trx_BatchImportTB_Budget
         Me.cboPlan.MaxLength = Nothing
         Me.cboPlan.Name = "cboPlan"
         Me.cboPlan.OrderBy = Nothing
-        Me.cboPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.AUTO
+        Me.cboPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPlan.ReturnValue = Nothing
         Me.cboPlan.RowsPerPage = 0
         Me.cboPlan.SetQuerry = Nothing
@@ -301,7 +301,7 @@ Partial Class Trx_BatchImportTB_Budget
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.STRING
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -310,7 +310,7 @@ Partial Class Trx_BatchImportTB_Budget
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.AUTO
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -342,7 +342,7 @@ Partial Class Trx_BatchImportTB_Budget
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.STRING
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Location = New System.Drawing.Point(142, 60)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True
@@ -388,7 +388,7 @@ Partial Class Trx_BatchImportTB_Budget
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.STRING
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -397,7 +397,7 @@ Partial Class Trx_BatchImportTB_Budget
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.MANUAL
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing

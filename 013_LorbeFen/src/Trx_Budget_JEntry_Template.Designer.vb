@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_Budget_JEntry_Template
-    Inherits LorbeFen.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -168,7 +168,7 @@ Partial Class Trx_Budget_JEntry_Template
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.cString
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -177,7 +177,7 @@ Partial Class Trx_Budget_JEntry_Template
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.PK
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -204,7 +204,7 @@ Partial Class Trx_Budget_JEntry_Template
         Me.cboInvestingCo.assemblyName = "LorbeFen"
         Me.cboInvestingCo.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestingCo.ConnectionString = Nothing
-        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.cString
+        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestingCo.DecimalPoint = 0
         Me.cboInvestingCo.IncludeField = Nothing
         Me.cboInvestingCo.IncludeID = False
@@ -213,7 +213,7 @@ Partial Class Trx_Budget_JEntry_Template
         Me.cboInvestingCo.MaxLength = Nothing
         Me.cboInvestingCo.Name = "cboInvestingCo"
         Me.cboInvestingCo.OrderBy = Nothing
-        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.PK
+        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCo.ReturnValue = Nothing
         Me.cboInvestingCo.RowsPerPage = 0
         Me.cboInvestingCo.SetQuerry = Nothing
@@ -244,7 +244,7 @@ Partial Class Trx_Budget_JEntry_Template
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(174, 57)
         Me.txtCode.MaxLength = 20
         Me.txtCode.Name = "txtCode"
@@ -263,7 +263,7 @@ Partial Class Trx_Budget_JEntry_Template
         '
         'txtDescription
         '
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(174, 81)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -281,7 +281,7 @@ Partial Class Trx_Budget_JEntry_Template
         '
         'txtAggregate
         '
-        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate.Location = New System.Drawing.Point(601, 57)
         Me.txtAggregate.MaxLength = 100
         Me.txtAggregate.Name = "txtAggregate"
@@ -340,7 +340,7 @@ Partial Class Trx_Budget_JEntry_Template
         '
         'txtDiff
         '
-        Me.txtDiff.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtDiff.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDiff.Enabled = False
         Me.txtDiff.Location = New System.Drawing.Point(660, 484)
         Me.txtDiff.Name = "txtDiff"
@@ -350,7 +350,7 @@ Partial Class Trx_Budget_JEntry_Template
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(798, 461)
@@ -361,7 +361,7 @@ Partial Class Trx_Budget_JEntry_Template
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(660, 461)
@@ -382,7 +382,7 @@ Partial Class Trx_Budget_JEntry_Template
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemarks.Location = New System.Drawing.Point(92, 461)
         Me.txtRemarks.Multiline = True
@@ -413,7 +413,7 @@ Partial Class Trx_Budget_JEntry_Template
         '
         'txtAggregate3
         '
-        Me.txtAggregate3.DataType = DrateTix.FMerge_TextBox.intDataType.cString
+        Me.txtAggregate3.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate3.Location = New System.Drawing.Point(601, 81)
         Me.txtAggregate3.MaxLength = 20
         Me.txtAggregate3.Name = "txtAggregate3"

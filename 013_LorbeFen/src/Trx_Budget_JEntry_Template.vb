@@ -1,7 +1,7 @@
 Imports FmergeBusiness.clsData
 Imports FMergeBusiness.clsExtended
 Public Class Trx_Budget_JEntry_Template
-    Inherits LorbeFen.bsForm
+    Inherits DrateTix.bsForm
     Dim pclsTrxBudget_JEntryTemplate As New clsTrxBudget_JEntryTemplate
     Dim pclsTrxBudget_JEntry As New clsTrxBudget_JEntry
     Dim pclsJournal As New FMergeBusiness.clsJournalEntry

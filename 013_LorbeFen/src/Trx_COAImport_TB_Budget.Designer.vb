@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_COAImport_TB_Budget
-    Inherits LorbeFen.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -80,7 +80,7 @@ Partial Class Trx_COAImport_TB_Budget
         Me.cboPeriod.assemblyName = Nothing
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.strDataType
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -88,7 +88,7 @@ Partial Class Trx_COAImport_TB_Budget
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.customQuerry
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -142,7 +142,7 @@ Partial Class Trx_COAImport_TB_Budget
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.strDataType
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -150,7 +150,7 @@ Partial Class Trx_COAImport_TB_Budget
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.defaultQuerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -167,7 +167,7 @@ Partial Class Trx_COAImport_TB_Budget
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.strDataType
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -175,7 +175,7 @@ Partial Class Trx_COAImport_TB_Budget
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.defaultQuerry
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -215,7 +215,7 @@ Partial Class Trx_COAImport_TB_Budget
         Me.cboPlan.assemblyName = "LorbeFen"
         Me.cboPlan.BackColor = System.Drawing.Color.Transparent
         Me.cboPlan.ConnectionString = Nothing
-        Me.cboPlan.DataType = DrateTix.FMerge_LookUp.intDataType.strDataType
+        Me.cboPlan.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPlan.DecimalPoint = 0
         Me.cboPlan.IncludeField = Nothing
         Me.cboPlan.IncludeID = False
@@ -223,7 +223,7 @@ Partial Class Trx_COAImport_TB_Budget
         Me.cboPlan.MaxLength = Nothing
         Me.cboPlan.Name = "cboPlan"
         Me.cboPlan.OrderBy = Nothing
-        Me.cboPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.defaultQuerry
+        Me.cboPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPlan.ReturnValue = Nothing
         Me.cboPlan.RowsPerPage = 0
         Me.cboPlan.SetQuerry = Nothing

@@ -9,7 +9,7 @@ Imports FMergeBusiness
 ''' runs in one transaction.
 ''' </summary>
 Public Class Trx_CopyBudgetPlan
-    Inherits LorbeFen.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     '-----------------------------------------------------------------------------
     'PURPOSE: Initialize form

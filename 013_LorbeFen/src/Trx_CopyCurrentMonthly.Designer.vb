@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_CopyCurrentMonthly
-    Inherits LorbeFen.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -19,7 +19,7 @@ Partial Class Trx_CopyCurrentMonthly
         Me.components = New System.ComponentModel.Container
         Me.BlendPanel1 = New VbPowerPack.BlendPanel
         Me.ProgressBarCOA = New System.Windows.Forms.ProgressBar
-        Me.cboPeriod = New DrateTix.DralaNor_LookUp
+        Me.cboPeriod = New DrateTix.FMerge_LookUp
         Me.lblPeriod = New System.Windows.Forms.Label
         Me.ChkAll = New System.Windows.Forms.CheckBox
         Me.ErrorProvider = New System.Windows.Forms.ErrorProvider(Me.components)
@@ -70,7 +70,7 @@ Partial Class Trx_CopyCurrentMonthly
         Me.cboPeriod.assemblyName = Nothing
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.CharType
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -78,7 +78,7 @@ Partial Class Trx_CopyCurrentMonthly
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Normal
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -131,7 +131,7 @@ Partial Class Trx_CopyCurrentMonthly
     End Sub
     Friend WithEvents BlendPanel1 As VbPowerPack.BlendPanel
     Public WithEvents ProgressBarCOA As System.Windows.Forms.ProgressBar
-    Friend WithEvents cboPeriod As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
     Friend WithEvents lblPeriod As System.Windows.Forms.Label
     Friend WithEvents ChkAll As System.Windows.Forms.CheckBox
     Friend WithEvents ErrorProvider As System.Windows.Forms.ErrorProvider

@@ -2,12 +2,12 @@ Imports DralaNorBusiness.clsData
 Imports VB = Microsoft.VisualBasic
 
 Public Class Trx_CopyCurrentMonthly
-    Inherits LorbeFen.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     Private pclsCurrencyMonthly As New clsCurrencyMonthly_Bugdet
     Private PrevPeriodCode As String
 
-    Public Sub New(ByRef objcboPeriod As DrateTix.DralaNor_LookUp)
+    Public Sub New(ByRef objcboPeriod As DrateTix.FMerge_LookUp)
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
@@ -106,14 +106,14 @@ Public Class Trx_CopyCurrentMonthly
                     dt2 = Nothing
                     ProgressBarCOA.Value = ProgressBarCOA.Value + 5
 
-                    Dim gobjDGVEntry As New DrateTix.DralaNor_DataGridViewEntry
+                    Dim gobjDGVEntry As New DrateTix.FMerge_DataGridViewEntry
 
                     Call pclsCurrencyMonthly.gf_IntializeForm(gobjDGVEntry, cboPeriod, "default", "Copy")
                     Call pclsCurrencyMonthly.gf_SaveRecord(gobjDGVEntry, Me.cboPeriod, "M_CurrencyMonthly_Budget")
 
                     ProgressBarCOA.Value = ProgressBarCOA.Value + 5
                 Else
-                    Dim MonthlyGridEntry As New DrateTix.DralaNor_DataGridViewEntry
+                    Dim MonthlyGridEntry As New DrateTix.FMerge_DataGridViewEntry
                     Dim CountPeriod As Integer
                     If pclsCurrencyMonthly.gf_CheckMultiPeriod(CountPeriod) = False Then
                         gclsError.gf_ErrorHandler("copy failure about transaction date.", MessageBoxButtons.OK, MessageBoxIcon.Warning, True)

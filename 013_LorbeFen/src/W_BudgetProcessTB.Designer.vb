@@ -419,8 +419,8 @@ Partial Class W_BudgetProcessTB
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.PositiveOnly
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.decimal
+        Me.txtTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalCredit.DecimalPoint = 2
         Me.txtTotalCredit.Enabled = false
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
@@ -433,8 +433,8 @@ Partial Class W_BudgetProcessTB
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.PositiveOnly
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.decimal
+        Me.txtTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalDebit.DecimalPoint = 2
         Me.txtTotalDebit.Enabled = false
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
@@ -457,8 +457,8 @@ Partial Class W_BudgetProcessTB
         '
         'txtRoundDiff
         '
-        Me.txtRoundDiff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.PositiveOnly
-        Me.txtRoundDiff.DataType = DrateTix.FMerge_NumberBox.intDataType.decimal_2Value
+        Me.txtRoundDiff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtRoundDiff.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtRoundDiff.DecimalPoint = 2
         Me.txtRoundDiff.Font = New System.Drawing.Font("Microsoft Sans Serif", 9!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
         Me.txtRoundDiff.Location = New System.Drawing.Point(266, 432)
@@ -471,8 +471,8 @@ Partial Class W_BudgetProcessTB
         '
         'txtExcDiff
         '
-        Me.txtExcDiff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.PositiveOnly
-        Me.txtExcDiff.DataType = DrateTix.FMerge_NumberBox.intDataType.decimal_2Value
+        Me.txtExcDiff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtExcDiff.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtExcDiff.DecimalPoint = 2
         Me.txtExcDiff.Font = New System.Drawing.Font("Microsoft Sans Serif", 9!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
         Me.txtExcDiff.Location = New System.Drawing.Point(266, 459)
@@ -928,7 +928,7 @@ Partial Class W_BudgetProcessTB
         Me.cboPlan.assemblyName = "LorbeFen"
         Me.cboPlan.BackColor = System.Drawing.Color.Transparent
         Me.cboPlan.ConnectionString = Nothing
-        Me.cboPlan.DataType = DrateTix.FMerge_LookUp.intDataType.decimal
+        Me.cboPlan.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPlan.DecimalPoint = 0
         Me.cboPlan.IncludeField = Nothing
         Me.cboPlan.IncludeID = false
@@ -937,7 +937,7 @@ Partial Class W_BudgetProcessTB
         Me.cboPlan.MaxLength = Nothing
         Me.cboPlan.Name = "cboPlan"
         Me.cboPlan.OrderBy = Nothing
-        Me.cboPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Default]
+        Me.cboPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboPlan.ReturnValue = Nothing
         Me.cboPlan.RowsPerPage = 0
         Me.cboPlan.SetQuerry = Nothing
@@ -993,8 +993,8 @@ Partial Class W_BudgetProcessTB
         '
         'txtPLCurRate
         '
-        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeOnly
-        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.decimal_2Value
+        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPLCurRate.DecimalPoint = 13
         Me.txtPLCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
         Me.txtPLCurRate.Location = New System.Drawing.Point(523, 392)
@@ -1006,7 +1006,7 @@ Partial Class W_BudgetProcessTB
         '
         'txtPLCurDesc
         '
-        Me.txtPLCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.string_1Value
+        Me.txtPLCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPLCurDesc.Enabled = false
         Me.txtPLCurDesc.Location = New System.Drawing.Point(372, 392)
         Me.txtPLCurDesc.Name = "txtPLCurDesc"
@@ -1015,7 +1015,7 @@ Partial Class W_BudgetProcessTB
         '
         'txtPLCurCode
         '
-        Me.txtPLCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.string_1Value
+        Me.txtPLCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPLCurCode.Enabled = false
         Me.txtPLCurCode.Location = New System.Drawing.Point(305, 392)
         Me.txtPLCurCode.Name = "txtPLCurCode"
@@ -1024,8 +1024,8 @@ Partial Class W_BudgetProcessTB
         '
         'txtCurRate
         '
-        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeOnly
-        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.decimal_2Value
+        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCurRate.DecimalPoint = 13
         Me.txtCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0,Byte))
         Me.txtCurRate.Location = New System.Drawing.Point(523, 350)
@@ -1037,7 +1037,7 @@ Partial Class W_BudgetProcessTB
         '
         'txtCurDesc
         '
-        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.string_1Value
+        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurDesc.Enabled = false
         Me.txtCurDesc.Location = New System.Drawing.Point(372, 350)
         Me.txtCurDesc.Name = "txtCurDesc"
@@ -1046,7 +1046,7 @@ Partial Class W_BudgetProcessTB
         '
         'txtCurCode
         '
-        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.string_1Value
+        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurCode.Enabled = false
         Me.txtCurCode.Location = New System.Drawing.Point(305, 350)
         Me.txtCurCode.Name = "txtCurCode"
@@ -1150,7 +1150,7 @@ Partial Class W_BudgetProcessTB
         '
         'txtLocation
         '
-        Me.txtLocation.DataType = DrateTix.FMerge_TextBox.intDataType.string_1Value
+        Me.txtLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtLocation.Location = New System.Drawing.Point(305, 301)
         Me.txtLocation.Name = "txtLocation"
         Me.txtLocation.Size = New System.Drawing.Size(289, 20)
@@ -1203,7 +1203,7 @@ Partial Class W_BudgetProcessTB
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.decimal
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = false
@@ -1212,7 +1212,7 @@ Partial Class W_BudgetProcessTB
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.My_Function
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -1238,7 +1238,7 @@ Partial Class W_BudgetProcessTB
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.decimal
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = false
@@ -1247,7 +1247,7 @@ Partial Class W_BudgetProcessTB
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Default]
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -1264,7 +1264,7 @@ Partial Class W_BudgetProcessTB
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.decimal
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = false
@@ -1273,7 +1273,7 @@ Partial Class W_BudgetProcessTB
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Default]
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing

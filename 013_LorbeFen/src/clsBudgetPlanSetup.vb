@@ -30,7 +30,7 @@ Public Class clsBudgetPlanSetup
     Public Overrides Function gf_Validate() As Boolean
 
     End Function
-    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DralaNor_DataGridView_Ext, ByRef txtCode As DralaNor_TextBox, ByRef txtDescription As DralaNor_TextBox) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridView_Ext, ByRef txtCode As FMerge_TextBox, ByRef txtDescription As FMerge_TextBox) As Boolean
         Dim lSqlParameter As SqlClient.SqlParameter
         Dim strProcedure As String
         Dim lDataSet As DataSet
@@ -198,7 +198,7 @@ Public Class clsBudgetPlanSetup
             Return Nothing
         End Try
     End Function
-    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtCode As DralaNor_TextBox, ByRef txtDescription As DralaNor_TextBox, ByRef sFinCode As String) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtCode As FMerge_TextBox, ByRef txtDescription As FMerge_TextBox, ByRef sFinCode As String) As Boolean
         Dim lDataset As DataSet
         Dim sCode As String
         Dim sString As String

@@ -45,7 +45,7 @@ Public Class clsReportingGroup
     ''' Fills the summary grid with every reporting group of the current group. The internal key
     ''' column stays in the data source but is hidden.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.DralaNor_DataGridView_Ext) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext) As Boolean
         Dim ds As DataSet
         Dim ph_GroupCode As New SqlClient.SqlParameter()
         Dim strSp As String
@@ -79,7 +79,7 @@ Public Class clsReportingGroup
     ''' Rebuilds the entity picker from scratch. It lists only entities of the current group,
     ''' ordered by description, plus an unbound Select checkbox column.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef dgvSelectEntity As DrateTix.DralaNor_DataGridView, ByRef sFinCode As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSelectEntity As DrateTix.FMerge_DataGridView, ByRef sFinCode As String) As Boolean
         Dim strSql As String
         Dim ds As New DataSet
         Dim ch As System.Windows.Forms.DataGridViewCheckBoxColumn
@@ -124,8 +124,8 @@ Public Class clsReportingGroup
     ''' <summary>
     ''' Stops at the first failing rule, so only one error is shown at a time.
     ''' </summary>
-    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtCode As DrateTix.DralaNor_TextBox, _
-                                ByRef txtDescription As DrateTix.DralaNor_TextBox, ByRef dgvSelectEntity As DrateTix.DralaNor_DataGridView, ByRef sFinCode As String) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtCode As DrateTix.FMerge_TextBox, _
+                                ByRef txtDescription As DrateTix.FMerge_TextBox, ByRef dgvSelectEntity As DrateTix.FMerge_DataGridView, ByRef sFinCode As String) As Boolean
         Dim blnValid As Boolean = True
         Dim iCnt, iCntRowCouont As Integer
         Dim strCode, strDesc As String
@@ -204,7 +204,7 @@ Public Class clsReportingGroup
     ''' Duplicate check for a code or description. When sFinCode is set, that record itself is left
     ''' out, so saving an edit without changing the text is not reported as a clash.
     ''' </summary>
-    Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtObjext As DrateTix.DralaNor_TextBox, ByRef sFinCode As String, ByRef iType As Int16) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtObjext As DrateTix.FMerge_TextBox, ByRef sFinCode As String, ByRef iType As Int16) As Boolean
         Dim ds As DataSet
         Dim s_Sql_Chk As String
         Dim strObj As String
@@ -259,8 +259,8 @@ VAL_1:
     ''' or, on a False return or an exception, everything is rolled back. An empty sFinCode means
     ''' insert; otherwise it is the key of the group being updated.
     ''' </summary>
-    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef txtCode As DrateTix.DralaNor_TextBox, _
-                                    ByRef txtDescription As DrateTix.DralaNor_TextBox, ByRef dgvSelectEntity As DrateTix.DralaNor_DataGridView, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef txtCode As DrateTix.FMerge_TextBox, _
+                                    ByRef txtDescription As DrateTix.FMerge_TextBox, ByRef dgvSelectEntity As DrateTix.FMerge_DataGridView, ByRef sFormName As String) As Boolean
         Dim strSPName, strOperation As String
         Dim strFinCode As String
 
@@ -383,7 +383,7 @@ VAL_1:
     ''' <summary>
     ''' Inserts one detail row per ticked entity. Rows whose Select is Nothing or False are skipped.
     ''' </summary>
-    Private Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef dgvSelectEntity As DrateTix.DralaNor_DataGridView) As Boolean
+    Private Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef dgvSelectEntity As DrateTix.FMerge_DataGridView) As Boolean
         Dim strSPName As String
         Dim iCnt As Integer
         Dim ph_FinCode As New SqlClient.SqlParameter()
@@ -425,9 +425,9 @@ VAL_1:
     ''' Loads the header into the text boxes, then ticks the stored member entities. If no header
     ''' row is found, the text boxes keep their previous text.
     ''' </summary>
-    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef txtCode As DrateTix.DralaNor_TextBox, _
-                                        ByRef txtDescription As DrateTix.DralaNor_TextBox, _
-                                        ByRef dgvSelectEntity As DrateTix.DralaNor_DataGridView) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef txtCode As DrateTix.FMerge_TextBox, _
+                                        ByRef txtDescription As DrateTix.FMerge_TextBox, _
+                                        ByRef dgvSelectEntity As DrateTix.FMerge_DataGridView) As Boolean
 
         Dim strSql As String
         Dim ds As DataSet

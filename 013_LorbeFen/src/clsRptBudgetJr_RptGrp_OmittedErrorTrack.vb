@@ -26,8 +26,8 @@ Public Class clsRptBudgetJr_RptGrp_OmittedErrorTrack
 
     End Function
 
-    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.DralaNor_LookUp,
-                                               ByRef cboGroup As DrateTix.DralaNor_LookUp,
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp,
+                                               ByRef cboGroup As DrateTix.FMerge_LookUp,
                                                ByRef lblFromPeriod As Windows.Forms.Label) As Boolean
         'Purpose:           Function to initialize form with necessary value
         Try
@@ -57,8 +57,8 @@ Public Class clsRptBudgetJr_RptGrp_OmittedErrorTrack
     End Function
 
     Public Overloads Function gf_Validate(ByRef ErrorProvider As Windows.Forms.ErrorProvider,
-                                           ByRef cboFromPeriod As DrateTix.DralaNor_LookUp,
-                                           ByRef cboGroup As DrateTix.DralaNor_LookUp) As Boolean
+                                           ByRef cboFromPeriod As DrateTix.FMerge_LookUp,
+                                           ByRef cboGroup As DrateTix.FMerge_LookUp) As Boolean
 
         'Purpose:           Function to validate the value in the control
         Try
@@ -88,8 +88,8 @@ Public Class clsRptBudgetJr_RptGrp_OmittedErrorTrack
     ''' Callers should run gf_Validate first so both lookups hold a value.
     ''' </summary>
     Public Sub gf_ProcessReport(ByRef Rpt_Container As DralanorReport.Rpt_Container,
-                                ByRef cboFromPeriod As DrateTix.DralaNor_LookUp,
-                                ByRef cboGroup As DrateTix.DralaNor_LookUp,
+                                ByRef cboFromPeriod As DrateTix.FMerge_LookUp,
+                                ByRef cboGroup As DrateTix.FMerge_LookUp,
                                 ByRef chkMultiplePeiod As CheckBox)
 
         'Purpose:    to execute the store procedure and build the dataset for printing

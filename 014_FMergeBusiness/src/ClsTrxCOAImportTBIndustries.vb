@@ -28,7 +28,7 @@ Public Class clsTrxCOAImportTBIndustries
     ''' Credit equals the balance's net. Example: grid 700/200 and balance 900/400 both net 500, so
     ''' it passes.
     ''' </summary>
-    Public Function gf_Validate(ByRef sCode As String, ByRef sDesc As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef sFDebit As String, ByRef sFCredit As String) As Boolean
+    Public Overloads Function gf_Validate(ByRef sCode As String, ByRef sDesc As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef sFDebit As String, ByRef sFCredit As String) As Boolean
         Try
             gf_Validate = True
             ' An empty code or description fails without a message, and the totals check below
@@ -66,7 +66,7 @@ Public Class clsTrxCOAImportTBIndustries
     ''' This dispatches on sType. "Balance" fills the ByRef totals and returns no DataSet. Any other
     ''' sType returns Nothing.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sImportCode As String, ByRef sType As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef FinCOACode As String, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sImportCode As String, ByRef sType As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef FinCOACode As String, _
     ByRef FinPeriodCode As String, Optional ByRef subEntityCode As String = "", Optional ByRef sRate As Double = 0, Optional ByRef TBType As String = "", Optional ByRef sForexDebit As Double = 0, _
     Optional ByRef sForexCredit As Double = 0) As DataSet
         Try
@@ -404,7 +404,7 @@ Public Class clsTrxCOAImportTBIndustries
         End Try
     End Function
 
-    Public Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
             Call SaveSummaryRecord(sImportCode, dgvDetails)
 

@@ -39,7 +39,7 @@ Public Class clsBalanceSheet
     ''' Sets up the period, group, entity and level lookups for the selection form. The group
     ''' default and the level default are set last, after every lookup has its connection and query.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboEnntity As FMerge_LookUp, ByRef chkJournal As CheckBox, ByRef chkShowDetail As CheckBox, ByRef cboLevel As FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboEnntity As FMerge_LookUp, ByRef chkJournal As CheckBox, ByRef chkShowDetail As CheckBox, ByRef cboLevel As FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
         Try
             'Retrieve data from Setup 
             pgTransactionYearType = globalModule.gTransactionYearType
@@ -96,7 +96,7 @@ Public Class clsBalanceSheet
     ''' Fills the custom layout grid with the balance sheet layouts ("BS") for clsData.GroupId. It
     ''' then adds a Select check column so the user can pick one layout.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgObject As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgObject As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
             Dim strSPCommand As String
             Dim pCmdParam() As SqlParameter
@@ -817,7 +817,7 @@ Public Class clsBalanceSheet
     ''' layout. It stops at the first failure and marks that control. On success, intCustomize holds
     ''' the Fin_CustomReport id of the ticked layout.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, _
                                 ByRef cboEntity As FMerge_LookUp, ByRef cboLevel As FMerge_LookUp, Optional ByVal dgReportList As FMerge_DataGridViewEntry = Nothing, _
                                 Optional ByRef intCustomize As Integer = 0, Optional ByRef blnIsWithForeignAmt As Boolean = False) As Boolean
         Try

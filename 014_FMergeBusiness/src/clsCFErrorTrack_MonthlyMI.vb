@@ -44,7 +44,7 @@ Public Class clsCFErrorTrack_MonthlyMI
     ''' Copies the global year type at setup so the period label shows it. gf_Validate reads the
     ''' global value directly.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromEntity As FMerge_LookUp, ByRef cboToEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboType As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromEntity As FMerge_LookUp, ByRef cboToEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboType As FMerge_LookUp) As Boolean
         Try
             pgTransactionCashFlowYearType = gTransactionCashFlowYearType
 
@@ -74,7 +74,7 @@ Public Class clsCFErrorTrack_MonthlyMI
     ''' out EntityTypeCode '5'. The inner join gives one row per history row, so DISTINCT is needed
     ''' to list each entity once.
     ''' </summary>
-    Private Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp) As Boolean
+    Private Overloads Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp) As Boolean
         Try
             With cboEntity
                 .ConnectionString = clsConnection.strConnection
@@ -98,7 +98,7 @@ Public Class clsCFErrorTrack_MonthlyMI
     ''' Checks From, To, Period and Type in that order and stops at the first empty one, so only one
     ''' field is flagged per call. An exception also returns False.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromEntity As FMerge_LookUp, ByRef cboToEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboType As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromEntity As FMerge_LookUp, ByRef cboToEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboType As FMerge_LookUp) As Boolean
         Try
             Dim str As String
             gf_Validate = True

@@ -44,7 +44,7 @@ Public Class clsCFErrorTrack_NonCash
     ''' names taken from M_Entity_Details. The entity lookup lists every entity of the company, with
     ''' no history join and no entity-type filter.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboEnntity As FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboEnntity As FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
         Try
             pgTransactionCashFlowYearType = gTransactionCashFlowYearType
 
@@ -136,7 +136,7 @@ Public Class clsCFErrorTrack_NonCash
     ''' A period is required. A group or an entity is enough; when both are blank, the error is
     ''' placed on the group field. Trim makes a whitespace-only entry count as empty.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             gf_Validate = True
@@ -197,7 +197,7 @@ Public Class clsCFErrorTrack_Transfer
 
 #Region "Initialize Form"
 
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboEnntity As FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboView As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboEnntity As FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboView As FMerge_LookUp) As Boolean
         Try
             pgTransactionCashFlowYearType = gTransactionCashFlowYearType
 
@@ -303,7 +303,7 @@ Public Class clsCFErrorTrack_Transfer
     ''' Same period and group-or-entity rules as the non-cash report. The view is checked last, so
     ''' its error appears only once the earlier fields pass.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef cboView As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef cboView As FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             gf_Validate = True

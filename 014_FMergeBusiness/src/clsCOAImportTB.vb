@@ -31,7 +31,7 @@ Public Class clsCOAImportTB
     ''' <summary>
     ''' Only configures the lookups. Each lookup is limited to the current company's group.
     ''' </summary>
-    Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp, _
+    Overloads Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp, _
                                ByRef cboEntity As FMerge_LookUp, _
                                ByRef cboPeriod As FMerge_LookUp, _
                                ByRef lblPeriod As Label) As Boolean
@@ -66,7 +66,7 @@ Public Class clsCOAImportTB
     ''' Rebuilds the grid from scratch on every call, so it can run again after the selection
     ''' changes.
     ''' </summary>
-    Function gf_RetrieveRecord(ByRef dgvImportedTB As FMerge_DataGridViewEntry, _
+    Overloads Function gf_RetrieveRecord(ByRef dgvImportedTB As FMerge_DataGridViewEntry, _
                                             ByRef cboGroup As FMerge_LookUp, _
                                             ByRef cboEntity As FMerge_LookUp, _
                                             ByRef cboPeriod As FMerge_LookUp) As DataSet

@@ -41,7 +41,7 @@ Public Class clsCashFlow
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEnntity As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboMethod As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEnntity As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboMethod As DrateTix.FMerge_LookUp) As Boolean
         Try
             ' The year type is copied once here, and the label below shows this copy. A later
             ' change to gTransactionCashFlowYearType is not shown until this method runs again.
@@ -439,7 +439,7 @@ Public Class clsCashFlow
     ''' Checks run in screen order and stop at the first failure, so at most one error icon shows at
     ''' a time. Text values that contain only spaces count as empty.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboLevel As DrateTix.FMerge_LookUp, ByRef cboMethod As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboLevel As DrateTix.FMerge_LookUp, ByRef cboMethod As DrateTix.FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             ' The result starts as True. Each failed check sets it to False before leaving.

@@ -29,7 +29,7 @@ Public Class clsCashFlowErrorTracking
     End Function
 
 #Region "New Function - Available only on this Class"
-    Public Function gf_IntializeForm(ByRef dgvResult As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvResult As DrateTix.FMerge_DataGridViewEntry) As Boolean
 
         ' The button column is bound to no data field. UseColumnTextForButtonValue makes every row
         ' show "Edit" whatever the cell holds.
@@ -137,7 +137,7 @@ Public Class clsCashFlowErrorTracking
     ''' Stops at the first failure, so at most one error is flagged. A period is required, and a
     ''' group or an entity is enough on its own.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Dim ReturnValue As Boolean = True
 
 

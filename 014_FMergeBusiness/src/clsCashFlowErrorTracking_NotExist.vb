@@ -36,7 +36,7 @@ Public Class clsCashFlowErrorTracking_NotExist
     ''' Rebuilds the grid from scratch with two read-only text columns. Does nothing when the grid
     ''' is Nothing.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvResult As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvResult As DrateTix.FMerge_DataGridViewEntry) As Boolean
         If Not dgvResult Is Nothing Then
             With dgvResult
                 If .Rows.Count > 0 Then .Rows.Clear()
@@ -119,7 +119,7 @@ Public Class clsCashFlowErrorTracking_NotExist
 
 
     End Function
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Dim ReturnValue As Boolean = True
 
 

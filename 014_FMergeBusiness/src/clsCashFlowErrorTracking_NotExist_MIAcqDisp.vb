@@ -36,7 +36,7 @@ Public Class clsCashFlowErrorTracking_NotExist_MIAcqDisp
     ''' Rebuilds the grid with two read-only text columns, code and description. Does nothing when
     ''' the grid is Nothing.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvResult As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvResult As DrateTix.FMerge_DataGridViewEntry) As Boolean
         If Not dgvResult Is Nothing Then
             With dgvResult
                 If .Rows.Count > 0 Then .Rows.Clear()
@@ -131,7 +131,7 @@ Public Class clsCashFlowErrorTracking_NotExist_MIAcqDisp
 
 
     End Function
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Dim ReturnValue As Boolean = True
 
 

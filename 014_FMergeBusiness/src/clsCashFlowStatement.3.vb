@@ -11,7 +11,7 @@ Partial Public Class clsCashFlowStatement
     ''' returns True even when no header row matches; the later queries still run and clear their
     ''' grids. It returns False only when an exception is caught.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef dgvSummary As FMerge_DataGridView_Ext,
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef dgvSummary As FMerge_DataGridView_Ext,
                                       ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp,
                                       ByRef cboPeriod As FMerge_LookUp, ByRef cboMainCat As FMerge_LookUp,
                                       ByRef cboSubCat As FMerge_LookUp, ByRef dgvCashFlowMovement As FMerge_DataGridViewEntry,

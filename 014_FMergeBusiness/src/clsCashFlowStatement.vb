@@ -58,7 +58,7 @@ Partial Public Class clsCashFlowStatement
     ''' grids, header and description, the selected period's lock and the stored record's lock. On a
     ''' grid error it switches to that grid's tab so the user sees the marks.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef cboPeriod As FMerge_LookUp, _
                                 ByRef cboGroup As FMerge_LookUp, _
                                 ByRef cboEntity As FMerge_LookUp, _
@@ -221,7 +221,7 @@ Partial Public Class clsCashFlowStatement
     ''' Checks period, group or entity, main category and sub category in that order. It stops at
     ''' the first blank one, so only one error shows at a time. A group or an entity is enough.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef cboPeriod As FMerge_LookUp, _
                                 ByRef cboGroup As FMerge_LookUp, _
                                 ByRef cboEntity As FMerge_LookUp, _
@@ -268,7 +268,7 @@ Partial Public Class clsCashFlowStatement
     ''' period. A group entry is stored with no entity, and an entity entry with no sub group.
     ''' ISNULL(x,0) on both sides makes NULL and 0 match.
     ''' </summary>
-    Private Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef cboPeriod As FMerge_LookUp, _
                                 ByRef cboGroup As FMerge_LookUp, _
                                 ByRef cboEntity As FMerge_LookUp, _

@@ -151,13 +151,13 @@ Public Class clsConnection
     End Function
 
     Public Shared Function gf_ExecuteStoredProcedureDataSet(ByVal commandType As CommandType, ByVal commandText As String, ByVal ParamArray commandParameters() As SqlParameter) As DataSet
-        Return SqlHelper.ExecuteDataset(strConnection, commandText, commandParameters)
+        Return SqlHelper.ExecuteDataset(strConnection, commandType, commandText, commandParameters)
     End Function
 
     Public Shared Function gf_ExecuteStoredProcedureDataSet(ByVal bSQLTrans As Boolean, ByVal commandType As CommandType, ByVal commandText As String, ByVal ParamArray commandParameters() As SqlParameter) As DataSet
         ' Runs on the shared transaction, so call it only between gf_BeginTrans and gf_CommitTrans
         ' or gf_RollbackTrans.
-        Return SqlHelper.ExecuteDataset(objSQLTransaction, commandText, commandParameters)
+        Return SqlHelper.ExecuteDataset(objSQLTransaction, commandType, commandText, commandParameters)
     End Function
 
     '++End 3.5

@@ -62,6 +62,14 @@ Public MustInherit Class clsData
     Enum Modified
         Clean
         Dirty
+        ' The other names screens give these two states.
+        No = Clean : [False] = Clean : NotDirty = Clean : UnModified = Clean : NotModified = Clean : NoModified = Clean : UnChanged = Clean : UnChange = Clean : NoChanged = Clean : NoChange = Clean : NotChange = Clean : No_Change = Clean
+        None = Clean : Saved = Clean : NoData = Clean : NoAction = Clean : NotModify = Clean : NotModifiy = Clean : UnModify = Clean : IsNotDirty = Clean : IsClean = Clean : IsUnMod = Clean : Not_Dirty = Clean : Not_Modified = Clean : _NotModify = Clean
+        DIRTY_NO = Clean : blnFalse = Clean : blnNoChange = Clean : dtNoChange = Clean : eNo = Clean : gbSaved = Clean : modf_False = Clean : menuSave = Clean : NoForm = Clean : NoValue = Clean : clear = Clean : match = Clean
+        Pristine = Clean : Original = Clean : Initialize = Clean : [Default] = Clean : [New] = Clean : NewRecord = Clean : Add = Clean : mbNew = Clean
+        Yes = Dirty : [True] = Dirty : Y = Dirty : Modified = Dirty : Changed = Dirty : Change = Dirty : Modify = Dirty : IsChanged = Dirty : IsDirty = Dirty : HasModified = Dirty : ModifiedField = Dirty : Modifiedtrue = Dirty : _Modified = Dirty
+        UnSaved = Dirty : NotSaved = Dirty : DirtyNotSaved = Dirty : TextChanged = Dirty : YesForm = Dirty : bIsModified = Dirty : blnTrue = Dirty : blnYesChange = Dirty : eYes = Dirty : gbDirty = Dirty : intDirty = Dirty : menuDirty = Dirty
+        modf_True = Dirty : nomatch = Dirty : mbNEdit = Dirty : Update = Dirty : UpdateMod = Dirty
     End Enum
 
     'Added on 20101012

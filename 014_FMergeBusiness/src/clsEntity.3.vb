@@ -10,7 +10,7 @@ Partial Public Class clsEntity
     ''' the current group in M_Entity_Main. iType 1 checks EntityFrontCode, 2 checks Description,
     ''' and any other value checks Short_Description. Returns False on a duplicate or on any error.
     ''' </summary>
-    Private Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef iType As Integer, ByRef txtObj As DrateTix.FMerge_TextBox, _
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef iType As Integer, ByRef txtObj As DrateTix.FMerge_TextBox, _
                         ByRef TabDetails As TabControl, ByRef sFinEntityMainCode As String) As Boolean
         Dim sSql As String
         Dim sField As String = ""
@@ -143,7 +143,7 @@ Partial Public Class clsEntity
     ''' group name (False) or group short name (True) in M_Entity_Details, limited to details whose
     ''' main entity belongs to the current group.
     ''' </summary>
-    Private Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef blnIsShortDesc As Boolean, ByRef objTextBox As DrateTix.FMerge_TextBox, _
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef blnIsShortDesc As Boolean, ByRef objTextBox As DrateTix.FMerge_TextBox, _
                               ByRef TabDetails As TabControl, ByRef sFinEntityMainCode As String) As Boolean
 
 
@@ -285,7 +285,7 @@ Partial Public Class clsEntity
     ''' entity. The main row is written first, then group details, share issued, history, investing
     ''' company, segments and, on insert only, one-time setup records.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvSelectIndustry As DrateTix.FMerge_DataGridView, ByRef sFinEntityMainCode As String, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvSelectIndustry As DrateTix.FMerge_DataGridView, ByRef sFinEntityMainCode As String, _
         ByRef Name As String, ByRef GroupName As String, ByRef ShortName As String, ByRef GroupShortName As String, ByRef cbogroup As DrateTix.FMerge_LookUp, ByRef IsGroup As Boolean, _
                  ByRef cboEntityType As DrateTix.FMerge_LookUp, ByRef cboInvestingCompanyName As DrateTix.FMerge_LookUp, _
                  ByRef txtTotalShare As String, ByRef txtNoofShare As String, ByRef dtpStart As Date, _

@@ -26,7 +26,7 @@ Partial Public Class clsExport
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef txtExportLocation As FMerge_TextBox, ByRef Name As String, ByRef sConsoleDefaultDir As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef txtExportLocation As FMerge_TextBox, ByRef Name As String, ByRef sConsoleDefaultDir As String) As Boolean
 
         Dim strSql As String
         Dim dsData As DataSet
@@ -56,7 +56,7 @@ Partial Public Class clsExport
     ''' <H1>Summary:</H1>
     ''' Thuc hien kiem tra du lieu nhap vao
     ''' </summary> 
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtImportLocation As FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtImportLocation As FMerge_TextBox) As Boolean
         Try
             gf_Validate = True
             ' Clears any message left by an earlier run so a corrected field shows no stale error.

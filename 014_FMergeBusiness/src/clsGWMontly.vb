@@ -40,7 +40,7 @@ Public Class clsGWMontly
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboEnntity As FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboType As FMerge_LookUp, ByRef chkIsGroup As CheckBox, ByRef cboGroup As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboEnntity As FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboType As FMerge_LookUp, ByRef chkIsGroup As CheckBox, ByRef cboGroup As FMerge_LookUp) As Boolean
         Try
             '-- get Trx Year Type From System Parameter
             pgTransactionYearType = gTransactionYearType
@@ -73,7 +73,7 @@ Public Class clsGWMontly
             gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
-    Function gf_IntializeForm(ByRef chkIsGroup As CheckBox, ByRef cboType As FMerge_LookUp) As Boolean
+    Overloads Function gf_IntializeForm(ByRef chkIsGroup As CheckBox, ByRef cboType As FMerge_LookUp) As Boolean
         '-----------------------------------
         '-- Purpose: Initilizing for cboType
         '-----------------------------------
@@ -233,7 +233,7 @@ Public Class clsGWMontly
     ''' Checks run in order and stop at the first failure, so at most one field is marked at a time.
     ''' Returns True only if every check passes.
     ''' </summary>
-    Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboType As FMerge_LookUp, _
+    Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboType As FMerge_LookUp, _
                         ByRef cboEntity As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp) As Boolean
         Dim type As String
         Try

@@ -323,7 +323,7 @@ Public Class clsCurrency
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgvCurrency As DrateTix.FMerge_DataGridViewEntry, ByRef chkAll As CheckBox) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvCurrency As DrateTix.FMerge_DataGridViewEntry, ByRef chkAll As CheckBox) As Boolean
         Try
             If dgvCurrency.Columns.Count > 0 Then dgvCurrency.Columns.Clear()
 
@@ -400,7 +400,7 @@ Public Class clsCurrency
 
     End Function
 
-    Public Function gf_SaveRecord(ByRef dgvCurrency As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvCurrency As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
             Dim param1 As SqlParameter = New SqlParameter("@Fin_CurrencyCode", SqlDbType.Int)
             Dim param2 As SqlParameter = New SqlParameter("@CurrencyCode", SqlDbType.NVarChar)

@@ -9,6 +9,26 @@ Imports System.Windows.Forms
 Partial Public Class clsImport
     Inherits clsData
 
+    Public Overrides Function gf_DeleteRecord() As Boolean
+
+    End Function
+
+    Public Overrides Function gf_IntializeForm() As Boolean
+
+    End Function
+
+    Public Overrides Function gf_RetrieveRecord() As DataSet
+
+    End Function
+
+    Public Overrides Function gf_SaveRecord() As Boolean
+
+    End Function
+
+    Public Overrides Function gf_Validate() As Boolean
+
+    End Function
+
 #Region "Declaration"
 
     ' General

@@ -39,7 +39,7 @@ Public Class clsIndustry_Transfer
     ''' Both lookups list the same groups of the current company. Picking the same group on both
     ''' sides is only blocked in gf_Validate.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromIndustry As FMerge_LookUp, ByRef cboToIndustry As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromIndustry As FMerge_LookUp, ByRef cboToIndustry As FMerge_LookUp) As Boolean
 
         Try
 
@@ -71,7 +71,7 @@ Public Class clsIndustry_Transfer
     ''' ticked. Returns True unless an exception is caught. An exception stops the loop, and rows
     ''' already moved stay in the target group, because each statement runs on its own connection.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvIndustry As FMerge_DataGridView, ByRef cboFromIndustry As FMerge_LookUp, ByRef cboToIndustry As FMerge_LookUp, ByRef ProgressBar As System.Windows.Forms.ProgressBar) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvIndustry As FMerge_DataGridView, ByRef cboFromIndustry As FMerge_LookUp, ByRef cboToIndustry As FMerge_LookUp, ByRef ProgressBar As System.Windows.Forms.ProgressBar) As Boolean
         Dim dsSaveCountry As DataSet
         Dim prmGroupCode As New SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
         Dim prmResultRtn As New SqlClient.SqlParameter("@ResultRtn", SqlDbType.Int)
@@ -156,7 +156,7 @@ Public Class clsIndustry_Transfer
 
 #Region "RetrieveRecord"
 
-    Public Function gf_RetrieveRecord(ByRef dgvIndustry As FMerge_DataGridView, ByRef cboFromIndustry As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvIndustry As FMerge_DataGridView, ByRef cboFromIndustry As FMerge_LookUp) As Boolean
         Dim dsSearch As DataSet
         Dim strQuerry As String
         Dim chkColumn As DataGridViewCheckBoxColumn
@@ -205,7 +205,7 @@ Public Class clsIndustry_Transfer
 
 #Region "Validation"
 
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvIndustry As FMerge_DataGridView, ByRef cboFromIndustry As FMerge_LookUp, ByRef cboToIndustry As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvIndustry As FMerge_DataGridView, ByRef cboFromIndustry As FMerge_LookUp, ByRef cboToIndustry As FMerge_LookUp) As Boolean
         Dim introw As Integer
         Dim intcount As Integer
         Try

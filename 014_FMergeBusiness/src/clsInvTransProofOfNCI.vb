@@ -36,7 +36,7 @@ Public Class clsInvTransProofOfNCI
 
 #End Region
 
-    Public Function gf_IntializeForm( _
+    Public Overloads Function gf_IntializeForm( _
                 ByRef cboFromPeriod As FMerge_LookUp, _
                 ByRef cboGroup As FMerge_LookUp, _
                 ByRef lblFromPeriod As Windows.Forms.Label) As Boolean
@@ -68,7 +68,7 @@ Public Class clsInvTransProofOfNCI
     ''' Checks the period before the group and stops at the first blank one, so at most one error
     ''' mark shows at a time. Returns True only when both pickers have text.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef cboFromPeriod As FMerge_LookUp, _
                                 ByRef cboGroup As FMerge_LookUp) As Boolean
         Try

@@ -19,7 +19,7 @@ Partial Public Class clsJournalEntry
     ''' ErrorText. Only the journal-number, next-year, dividend and year-lock auto-reversal failures
     ''' set BatchErrorStatus, so the other failures leave it as the caller passed it.
     ''' </summary>
-    Public Function gf_Validate(ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef txtTotalDebit As FMerge_TextBox, ByRef txtTotalCredit As FMerge_TextBox, ByRef cboInvestingCo As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef txtTotalDebit As FMerge_TextBox, ByRef txtTotalCredit As FMerge_TextBox, ByRef cboInvestingCo As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
     ByRef ErrorProvider As ErrorProvider, ByRef txtJournalNo As FMerge_TextBox, ByRef dtpDate As DateTimePicker, ByRef chkSegment As CheckBox, ByRef cboAggregate As FMerge_LookUp, Optional ByVal iFinCode As Integer = 0, Optional ByRef BatchErrorStatus As String = "", Optional ByRef blnAutoReversal As Boolean = False, Optional ByRef blnReclassType As Boolean = False) As Boolean
 
         Try
@@ -362,7 +362,7 @@ Partial Public Class clsJournalEntry
     ''' This returns True unless a journal with the same number exists in the current group. Any
     ''' exception also returns False, which the caller reports as a duplicate number.
     ''' </summary>
-    Private Function gf_Validate(ByRef sFinCode As String, ByRef txtJournalNo As FMerge_TextBox) As Boolean
+    Private Overloads Function gf_Validate(ByRef sFinCode As String, ByRef txtJournalNo As FMerge_TextBox) As Boolean
 
         Try
             Dim iJournalCode As Integer

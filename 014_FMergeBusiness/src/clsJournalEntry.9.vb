@@ -243,7 +243,7 @@ Partial Public Class clsJournalEntry
                         "       JournalType, AggregateCode FROM M_Entity_Main A WITH (NOLOCK) RIGHT OUTER JOIN Trx_Journal_Main B WITH (NOLOCK) LEFT OUTER JOIN" & _
                         "      M_Entity_Details C WITH (NOLOCK) ON B.SubGroupCode = C.Fin_Entity_Main_Code ON A.Fin_Entity_Main_Code = B.EntityCode " & _
                         "WHERE B.GroupCode = '" & gCompanyCode & "' AND JournalType = 'J' AND " & _
-                        "      AggregateEntityCode = '" & gf_QuoteText(cboEntity.get_Text("Fin_Entity_Main_Code")) & "'"
+                        "      AggregateEntityCode = '" & gf_QuoteText(cboEntity.Text("Fin_Entity_Main_Code")) & "'"
 
             If sFilter = "" Then
             Else
@@ -285,7 +285,7 @@ Partial Public Class clsJournalEntry
                         "       JournalType, AggregateCode FROM M_Entity_Main A WITH (NOLOCK) RIGHT OUTER JOIN Trx_Journal_Main B WITH (NOLOCK) LEFT OUTER JOIN" & _
                         "      M_Entity_Details C WITH (NOLOCK) ON B.SubGroupCode = C.Fin_Entity_Main_Code ON A.Fin_Entity_Main_Code = B.EntityCode " & _
                         "WHERE B.GroupCode = '" & gCompanyCode & "' AND JournalType = 'J' AND " & _
-                        "      AggregateEntityCode = '" & gf_QuoteText(cboEntity.get_Text("Fin_Entity_Main_Code")) & "'"
+                        "      AggregateEntityCode = '" & gf_QuoteText(cboEntity.Text("Fin_Entity_Main_Code")) & "'"
 
             If sFilter <> "" And sFilter2 = "" Then
                 strFinSQL = strFinSQL & " AND AggregateCode LIKE '%" & strFilter & "%'"
@@ -334,10 +334,10 @@ Partial Public Class clsJournalEntry
                         "                                 INNER JOIN M_Period C WITH (NOLOCK) ON " & _
                         "                                 A.GroupCode = C.GroupCode And JournalDate >= StartDate And JournalDate <= EndDate " & _
                         "                            WHERE A.GroupCode = '" & gCompanyCode & "' AND JournalType = 'J' AND " & _
-                        "                                  Fin_Period_Code <= '" & gf_QuoteText(cboPeriod.get_Text("Fin_Period_Code")) & "' AND " & _
-                        "                                  SubGroupCode = '" & gf_QuoteText(cboGroup.get_Text("Fin_Entity_Main_Code")) & "' AND " & _
-                        "                                  AggregateEntityCode = '" & gf_QuoteText(cboEntity.get_Text("Fin_Entity_Main_Code")) & "' AND " & _
-                        "                                  Fin_COA_Code = '" & gf_QuoteText(cboCOA.get_Text("Fin_COA_Code")) & "')"
+                        "                                  Fin_Period_Code <= '" & gf_QuoteText(cboPeriod.Text("Fin_Period_Code")) & "' AND " & _
+                        "                                  SubGroupCode = '" & gf_QuoteText(cboGroup.Text("Fin_Entity_Main_Code")) & "' AND " & _
+                        "                                  AggregateEntityCode = '" & gf_QuoteText(cboEntity.Text("Fin_Entity_Main_Code")) & "' AND " & _
+                        "                                  Fin_COA_Code = '" & gf_QuoteText(cboCOA.Text("Fin_COA_Code")) & "')"
 
             If sFilter = "" Then
             Else

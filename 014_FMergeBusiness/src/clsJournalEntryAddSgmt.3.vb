@@ -202,8 +202,8 @@ Partial Public Class clsJournalEntryAddSgmt
             '' Data to save
 dbInsert:
             prmGroupCode.Value = gCompanyCode
-            prmSubGroupCode.Value = cboInvestingCo.get_Text("Fin_Entity_Main_Code")
-            prmEntityCode.Value = cboEntity.get_Text("Fin_Entity_Main_Code")
+            prmSubGroupCode.Value = cboInvestingCo.Text("Fin_Entity_Main_Code")
+            prmEntityCode.Value = cboEntity.Text("Fin_Entity_Main_Code")
             prmJournalType.Value = "JAS"
             prmJournalNo.Value = CType(txtJournalNo, FMerge_TextBox).Text
             prmRemarks.Value = CType(txtRemarks, FMerge_TextBox).Text
@@ -214,9 +214,9 @@ dbInsert:
             ' a group. The other is sent as 0.
             If chkIsGroup.Checked Then
                 prmAggregateEntityCode.Value = 0
-                prmAggregateGroupCode.Value = cboAggregate.get_Text("Fin_Entity_Main_Code")
+                prmAggregateGroupCode.Value = cboAggregate.Text("Fin_Entity_Main_Code")
             Else
-                prmAggregateEntityCode.Value = cboAggregate.get_Text("Fin_Entity_Main_Code")
+                prmAggregateEntityCode.Value = cboAggregate.Text("Fin_Entity_Main_Code")
                 prmAggregateGroupCode.Value = 0
             End If
 
@@ -397,17 +397,17 @@ NormalExit:
                             ' Only the segment matching the selected type carries a code; the
                             ' other two are sent as 0. For example, "IsLocation" sends 0, the
                             ' column 8 code, 0.
-                            If cboSegmentType.get_Text("Code") = "IsIndustries" Then
+                            If cboSegmentType.Text("Code") = "IsIndustries" Then
                                 prmIndustriesCode.Value = clsExtended.IsDBNumberNothing(.Rows(i).Cells(7).Tag)
                                 prmLocationCode.Value = 0
                                 prmAssetsCode.Value = 0
 
-                            ElseIf cboSegmentType.get_Text("Code") = "IsLocation" Then
+                            ElseIf cboSegmentType.Text("Code") = "IsLocation" Then
                                 prmIndustriesCode.Value = 0
                                 prmLocationCode.Value = clsExtended.IsDBNumberNothing(.Rows(i).Cells(8).Tag)
                                 prmAssetsCode.Value = 0
 
-                            ElseIf cboSegmentType.get_Text("Code") = "IsAssets" Then
+                            ElseIf cboSegmentType.Text("Code") = "IsAssets" Then
                                 prmIndustriesCode.Value = 0
                                 prmLocationCode.Value = 0
                                 prmAssetsCode.Value = clsExtended.IsDBNumberNothing(.Rows(i).Cells(9).Tag)

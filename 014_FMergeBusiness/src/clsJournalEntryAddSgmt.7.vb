@@ -309,7 +309,7 @@ Partial Public Class clsJournalEntryAddSgmt
     ''' Rebuilds the entry grid, loads the journal summary for the current fiscal year, filters it
     ''' to the current period, and resets the lookups and the journal number.
     ''' </summary>
-    Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, _
+    Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, _
                             ByRef cboEntity As DrateTix.FMerge_LookUp, _
                             ByRef cboInvestingCo As DrateTix.FMerge_LookUp, _
                             ByRef txtJournalNo As DrateTix.FMerge_TextBox, _

@@ -28,7 +28,7 @@ Public Class clsM_FinancialYearLock
     ''' <summary>
     ''' Fills the year lookup, then shows the chosen year's dates, lock state and quarter count.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef txtStartDate As TextBox, ByRef txtEndDate As TextBox, ByRef txtNoOfQuarter As TextBox, ByRef cboYearLock As FMerge_LookUp, ByRef chkYearLock As CheckBox, ByRef sType As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef txtStartDate As TextBox, ByRef txtEndDate As TextBox, ByRef txtNoOfQuarter As TextBox, ByRef cboYearLock As FMerge_LookUp, ByRef chkYearLock As CheckBox, ByRef sType As String) As Boolean
         Dim sSql As String
         Dim DS As DataSet
         Dim DT As DataTable
@@ -92,7 +92,7 @@ Public Class clsM_FinancialYearLock
 
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboYearLock As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboYearLock As FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             gf_Validate = True
@@ -110,7 +110,7 @@ Public Class clsM_FinancialYearLock
         End Try
     End Function
 
-    Public Function gf_SaveRecord(ByRef chkYearLock As CheckBox, ByRef cboYearLock As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef chkYearLock As CheckBox, ByRef cboYearLock As FMerge_LookUp) As Boolean
         Dim sSql As String
         Dim sYearCode As String
         Dim sDescription As String

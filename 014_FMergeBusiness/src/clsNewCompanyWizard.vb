@@ -4,6 +4,26 @@ Imports System.Windows.Forms
 Partial Public Class clsNewCompanyWizard
     Inherits clsData
 
+    Public Overrides Function gf_DeleteRecord() As Boolean
+
+    End Function
+
+    Public Overrides Function gf_IntializeForm() As Boolean
+
+    End Function
+
+    Public Overrides Function gf_RetrieveRecord() As DataSet
+
+    End Function
+
+    Public Overrides Function gf_SaveRecord() As Boolean
+
+    End Function
+
+    Public Overrides Function gf_Validate() As Boolean
+
+    End Function
+
     Private sGroupCode As String
     Public Function gf_UpdateGroupProfile(ByRef cboRetainEarningAcc As FMerge_LookUp, _
                                           ByRef cboCurProfitLossAcc As FMerge_LookUp, _

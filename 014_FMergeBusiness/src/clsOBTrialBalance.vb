@@ -36,7 +36,7 @@ Public Class clsOBTrialBalance
 
 #End Region
 
-    Public Function gf_IntializeForm(ByRef cboEnntity As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEnntity As FMerge_LookUp) As Boolean
         Try
             With cboEnntity
                 .ConnectionString = strConnection
@@ -173,7 +173,7 @@ Public Class clsOBTrialBalance
     ''' Checks the entity before the level and stops at the first blank one. Returns True only when
     ''' both pickers have text.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboEntity As FMerge_LookUp, ByRef cboLevel As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboEntity As FMerge_LookUp, ByRef cboLevel As FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             gf_Validate = True

@@ -39,7 +39,7 @@ Public Class clsRegion_Transfer
     ''' Both lookups list the same regions, filtered by company and by sRegType. Picking the same
     ''' region on both sides is only blocked in gf_Validate.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromRegion As FMerge_LookUp, ByRef cboToRegion As FMerge_LookUp, ByRef sRegType As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromRegion As FMerge_LookUp, ByRef cboToRegion As FMerge_LookUp, ByRef sRegType As String) As Boolean
 
         Try
 
@@ -71,7 +71,7 @@ Public Class clsRegion_Transfer
     ''' stops the loop, and countries already moved stay in the target region, because each
     ''' statement runs on its own connection.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvCountry As FMerge_DataGridView, ByRef cboFromRegion As FMerge_LookUp, ByRef cboToRegion As FMerge_LookUp, ByRef ProgressBar As System.Windows.Forms.ProgressBar) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvCountry As FMerge_DataGridView, ByRef cboFromRegion As FMerge_LookUp, ByRef cboToRegion As FMerge_LookUp, ByRef ProgressBar As System.Windows.Forms.ProgressBar) As Boolean
         Dim dsSaveCountry As DataSet
         Dim prmGroupCode As New SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
         Dim prmResultRtn As New SqlClient.SqlParameter("@ResultRtn", SqlDbType.Int)
@@ -154,7 +154,7 @@ Public Class clsRegion_Transfer
 
 #Region "RetrieveRecord"
 
-    Public Function gf_RetrieveRecord(ByRef dgvCountry As FMerge_DataGridView, ByRef cboFromRegion As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvCountry As FMerge_DataGridView, ByRef cboFromRegion As FMerge_LookUp) As Boolean
         Dim dsSearch As DataSet
         Dim strQuerry As String
         Dim chkColumn As DataGridViewCheckBoxColumn
@@ -207,7 +207,7 @@ Public Class clsRegion_Transfer
 
 #Region "Validation"
 
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvCountry As FMerge_DataGridView, ByRef cboFromRegion As FMerge_LookUp, ByRef cboToRegion As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvCountry As FMerge_DataGridView, ByRef cboFromRegion As FMerge_LookUp, ByRef cboToRegion As FMerge_LookUp) As Boolean
         Dim introw As Integer
         Dim intcount As Integer
         Try

@@ -37,7 +37,7 @@ Inherits clsData
     ''' Binds the user and menu lookups, then moves the start date picker to 1 January of the year
     ''' it already holds.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboUser As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboUser As DrateTix.FMerge_LookUp, _
                                      ByRef cboMenu As DrateTix.FMerge_LookUp, _
                                      ByRef dtpStartDate As FMergeControl.FMerge_DatePicker) As Boolean
         Try
@@ -72,7 +72,7 @@ Inherits clsData
             paramEndDate.Value = ""
 
             With cboMenu
-                .QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TypeStoreProcedure
+                .QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
                 .ConnectionString = clsConnection.strConnection
                 .SetQuerry = "Finproc_Rpt_Sys_Audit_Trial"
                 .SQLParam(paramGroupcode, paramIsReport, paramUser, paramMenu, paramDateRange, paramStartDate, paramEndDate)
@@ -93,7 +93,7 @@ Inherits clsData
     ''' Returns False only when the date range is on and the start date is after the end date. The
     ''' marker goes on the end date picker. Equal dates pass, and an exception also gives False.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef chkDateRange As CheckBox, _
                                 ByRef dtpStartDate As FMergeControl.FMerge_DatePicker, _
                                 ByRef dtpEndDate As FMergeControl.FMerge_DatePicker) As Boolean

@@ -36,7 +36,7 @@ Public Class clsRptAuditTrialGroupFile
     ''' Same user list as the audit trail form: LoginId '1' left out, sorted by UserName, and
     ''' UserName returned.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboUser As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboUser As DrateTix.FMerge_LookUp) As Boolean
         Try
             'Create Sql Query to Bind the User Combo
             With cboUser

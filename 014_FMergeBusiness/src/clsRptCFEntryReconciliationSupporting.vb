@@ -48,7 +48,7 @@ Public Class clsRptCFEntryReconciliationSupporting
     ''' <summary>
     ''' Fills the main-category lookup with categories 2 to 5 of the current company group only.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboMainCategory As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboMainCategory As DrateTix.FMerge_LookUp) As Boolean
         Try
             With cboMainCategory
                 .ConnectionString = clsConnection.strConnection
@@ -65,7 +65,7 @@ Public Class clsRptCFEntryReconciliationSupporting
     ''' Stops at the first empty field, so only one error marker shows at a time. Either a group or
     ''' an entity is enough; only both blank is rejected.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboMainCategory As DrateTix.FMerge_LookUp, ByRef cboSubCategory As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboMainCategory As DrateTix.FMerge_LookUp, ByRef cboSubCategory As DrateTix.FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             gf_Validate = True
@@ -101,7 +101,7 @@ Public Class clsRptCFEntryReconciliationSupporting
     ''' <summary>
     ''' Checks only that an export folder was given, and moves focus there when it is blank.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtLocation As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtLocation As DrateTix.FMerge_TextBox) As Boolean
         Try
             gf_Validate = True
             ErrorProvider.Clear()

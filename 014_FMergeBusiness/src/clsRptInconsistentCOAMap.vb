@@ -222,7 +222,7 @@ Public Class clsRptInconsistentCOAMap
     ''' Checks run in screen order. The first failure puts the marker on that control and returns
     ''' False, and later checks are skipped. An exception also gives False.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                        ByRef cboEntity As DrateTix.FMerge_LookUp, _
                        ByRef chkAllEntities As CheckBox, _
                            ByRef cboFromYear As DrateTix.FMerge_LookUp, _

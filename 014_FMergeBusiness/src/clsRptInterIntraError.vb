@@ -200,7 +200,7 @@ Public Class clsRptInterIntraError : Inherits clsData
     ''' Checks the location first. A file name is required only when the default-name box is
     ''' unchecked.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As FMerge_TextBox, ByRef chkDefaultFile As CheckBox _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As FMerge_TextBox, ByRef chkDefaultFile As CheckBox _
                                 , ByRef txtFileName As TextBox) As Boolean
 
         ' Purposes     : Validate specific infomation before user export by Default Name
@@ -231,7 +231,7 @@ Public Class clsRptInterIntraError : Inherits clsData
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As FMerge_TextBox) As Boolean
 
         ' Purposes     : Validate specific infomation before user export
         ' Arguments    : ErrorProvider, txtImportLocation

@@ -36,7 +36,7 @@ Public Class clsRptInvestmentShareholdingHistory : Inherits FMergeBusiness.clsDa
     Public Overrides Function gf_Validate() As Boolean
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboInvestingCo As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboInvestingCo As DrateTix.FMerge_LookUp, _
                                      ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
 
         Try
@@ -75,7 +75,7 @@ Public Class clsRptInvestmentShareholdingHistory : Inherits FMergeBusiness.clsDa
     ''' The period is always required. If all transactions is unchecked, the investing company is
     ''' required, and the entity is also required unless all entities is checked.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
                                 ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                 ByRef chkAllTransaction As CheckBox, ByRef chkAllEntities As CheckBox) As Boolean
         Try
@@ -150,20 +150,20 @@ Public Class clsRptInvestmentShareholdingHistory : Inherits FMergeBusiness.clsDa
             pParamGroup.Value = clsData.GroupId
             ' A blank entity or investing company is sent as 0.
             If cboEntity.Text.Trim <> "" Then
-                pParamEntity.Value = cboEntity.get_Text("Fin_Entity_Main_Code")
+                pParamEntity.Value = cboEntity.Text("Fin_Entity_Main_Code")
             Else
                 pParamEntity.Value = 0
             End If
 
             If cboGroup.Text.Trim <> "" Then
-                pParamInvestingCompany.Value = cboGroup.get_Text("Fin_Entity_Main_Code")
+                pParamInvestingCompany.Value = cboGroup.Text("Fin_Entity_Main_Code")
             Else
                 pParamInvestingCompany.Value = 0
             End If
 
             ' There is no blank fallback here, so gf_Validate must already have rejected an empty
             ' period.
-            pParamFromPeriod.Value = cboFromPeriod.get_Text("Fin_Period_Code")
+            pParamFromPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
             pParamAllEntity.Value = chkAllEntities.Checked
             pParamAllTransaction.Value = chkAllTransaction.Checked
             ' The header is the yearly label followed by the period end date, as day, full month

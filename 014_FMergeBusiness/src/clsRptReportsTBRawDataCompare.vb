@@ -30,7 +30,7 @@ Public Class clsRptReportsTBRawDataCompare
     ''' shows an error. Returns True only when every check passes. cboFromPeriod may be Nothing, and
     ''' then the period check is skipped; the other lookups must be set.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                   ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
                                   ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                   ByRef cboBased As DrateTix.FMerge_LookUp, _
@@ -125,7 +125,7 @@ Public Class clsRptReportsTBRawDataCompare
     ''' Sets up the lookups for both comparison reports. cboFromPeriod and lblFromPeriod may be
     ''' Nothing when the screen has no period; the other controls are required.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
                                      ByRef cboEnntity As DrateTix.FMerge_LookUp, _
                                      ByRef lblFromPeriod As Label, _
                                      ByRef cboBased As DrateTix.FMerge_LookUp, _
@@ -184,7 +184,7 @@ Public Class clsRptReportsTBRawDataCompare
     ''' Points a lookup at the TBRawDataVersion rows of M_SystemParameter, ordered by ParameterID
     ''' and showing Description.
     ''' </summary>
-    Private Function gf_IntializeForm(ByRef cboVersion As DrateTix.FMerge_LookUp) As Boolean
+    Private Overloads Function gf_IntializeForm(ByRef cboVersion As DrateTix.FMerge_LookUp) As Boolean
 
         Try
 

@@ -32,7 +32,7 @@ Public Class clsRptShareholdingPercenatge
     ''' Unlike the comparison screen, both controls are required here, and neither is checked for
     ''' Nothing.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
                                      ByRef lblFromPeriod As Label) As Boolean
         Try
             pgTransactionYearType = gTransactionYearType
@@ -46,7 +46,7 @@ Public Class clsRptShareholdingPercenatge
     ''' <summary>
     ''' The period is the only field this report needs.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider,
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider,
                               ByRef cboFromPeriod As DrateTix.FMerge_LookUp) As Boolean
 
 

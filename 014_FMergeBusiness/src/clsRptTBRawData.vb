@@ -31,7 +31,7 @@ Public Class clsRptTBRawData
     ''' Validate input data on form before save
     ''' </summary>
     ''' <returns>True if validate sucessful</returns>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboToPeriod As FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboToPeriod As FMerge_LookUp, _
                                 ByRef cboEntity As FMerge_LookUp, ByRef cboLevel As FMerge_LookUp) As Boolean
         Dim blnResult As Boolean
         Dim sText As String = ""
@@ -140,7 +140,7 @@ Public Class clsRptTBRawData
     ''' Show master data on form
     ''' </summary>
     ''' <returns>True if load sucessful</returns>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboToPeriod As FMerge_LookUp, ByRef cboEnntity As FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboToPeriod As FMerge_LookUp, ByRef cboEnntity As FMerge_LookUp, _
                                      ByRef lblFromPeriod As Label, ByRef lblToPeriod As Label, ByRef cboLevel As FMerge_LookUp) As Boolean
         Try
             ' Copied before the labels below use it, so they read "From …" and "To …" with the

@@ -51,7 +51,7 @@ Public Class clsRpt_JournalListingBYCOA
     ''' This runs the five-argument overload first, which loads the entity and year lists and sets
     ''' the period labels, then loads the group, aggregate and view lists.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef cboAgrGroup As FMerge_LookUp, ByRef cboAgrEntity As FMerge_LookUp, ByRef cboFromYear As FMerge_LookUp, ByRef lblFromPeriod As System.Windows.Forms.Label, ByRef cboToYear As FMerge_LookUp _
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef cboAgrGroup As FMerge_LookUp, ByRef cboAgrEntity As FMerge_LookUp, ByRef cboFromYear As FMerge_LookUp, ByRef lblFromPeriod As System.Windows.Forms.Label, ByRef cboToYear As FMerge_LookUp _
                                     , ByRef lblToPeriod As System.Windows.Forms.Label, ByRef cboView As FMerge_LookUp, ByRef cboSortBy As FMerge_LookUp) As Boolean
         Try
             gf_IntializeForm(cboEntity, cboFromYear, lblFromPeriod, cboToYear, lblToPeriod)
@@ -88,7 +88,7 @@ Public Class clsRpt_JournalListingBYCOA
     ''' This loads the first year code and the period type for gCompanyCode, then fills the entity
     ''' and both year lookups.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, ByRef cboFromYear As FMerge_LookUp, ByRef lblFromPeriod As System.Windows.Forms.Label, ByRef cboToYear As FMerge_LookUp, ByRef lblToPeriod As System.Windows.Forms.Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, ByRef cboFromYear As FMerge_LookUp, ByRef lblFromPeriod As System.Windows.Forms.Label, ByRef cboToYear As FMerge_LookUp, ByRef lblToPeriod As System.Windows.Forms.Label) As Boolean
         Dim dsYear As DataSet
         Dim sSQLstring As String
         Try
@@ -178,7 +178,7 @@ Public Class clsRpt_JournalListingBYCOA
     ''' Used by the journal listing: the year and period rules first, then a view and a sort order
     ''' are required.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromYear As FMerge_LookUp, ByRef cboToYear As FMerge_LookUp, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboToPeriod As FMerge_LookUp _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromYear As FMerge_LookUp, ByRef cboToYear As FMerge_LookUp, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboToPeriod As FMerge_LookUp _
                                 , ByRef cboView As FMerge_LookUp, ByRef cboSortBy As FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
@@ -206,7 +206,7 @@ Public Class clsRpt_JournalListingBYCOA
     ''' <summary>
     ''' This checks only range order; empty values are left for the callers to reject.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromYear As FMerge_LookUp, ByRef cboToYear As FMerge_LookUp, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboToPeriod As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromYear As FMerge_LookUp, ByRef cboToYear As FMerge_LookUp, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboToPeriod As FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             gf_Validate = True
@@ -239,7 +239,7 @@ Public Class clsRpt_JournalListingBYCOA
     ''' Used by the equity listing: the year and period rules first, then an entity and a type
     ''' unless their All boxes are ticked.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromYear As FMerge_LookUp, ByRef cboToYear As FMerge_LookUp, ByRef cboFromPeriod As FMerge_LookUp _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromYear As FMerge_LookUp, ByRef cboToYear As FMerge_LookUp, ByRef cboFromPeriod As FMerge_LookUp _
                                , ByRef cboToPeriod As FMerge_LookUp, ByRef chkAllEntity As System.Windows.Forms.CheckBox, ByRef cboEntity As FMerge_LookUp, ByRef chkAllTB As System.Windows.Forms.CheckBox, ByRef cboType As FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()

@@ -38,7 +38,7 @@ Public Class clsTrialBalance
 
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboToPeriod As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboToPeriod As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             ' The result is set to True before the checks, so an exception raised after this line
@@ -62,7 +62,7 @@ Public Class clsTrialBalance
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboLevel As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboLevel As FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             gf_Validate = True
@@ -75,7 +75,7 @@ Public Class clsTrialBalance
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboToPeriod As DrateTix.FMerge_LookUp, ByRef cboEnntity As DrateTix.FMerge_LookUp, ByRef chkJournal As CheckBox, ByRef chkRemoveZero As CheckBox, ByRef lblFromPeriod As Label, ByRef lblToPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboToPeriod As DrateTix.FMerge_LookUp, ByRef cboEnntity As DrateTix.FMerge_LookUp, ByRef chkJournal As CheckBox, ByRef chkRemoveZero As CheckBox, ByRef lblFromPeriod As Label, ByRef lblToPeriod As Label) As Boolean
         Try
             ' The public field keeps the transaction year type, so the labels read "From " and "To
             ' " followed by that value.

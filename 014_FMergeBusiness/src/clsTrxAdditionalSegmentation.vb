@@ -477,13 +477,13 @@ Public Class clsTrxAdditionalSegmentation
             sEntityCode = "0"
             sSubGroupCode = "0"
 
-            If cboInvestingCo.Text.Trim <> "" Then sEntityCode = cboInvestingCo.get_Text("FIn_Entity_Main_Code")
-            If cboEntity.Text.Trim <> "" Then sSubGroupCode = cboEntity.get_Text("FIn_Entity_Main_Code")
+            If cboInvestingCo.Text.Trim <> "" Then sEntityCode = cboInvestingCo.Text("FIn_Entity_Main_Code")
+            If cboEntity.Text.Trim <> "" Then sSubGroupCode = cboEntity.Text("FIn_Entity_Main_Code")
             sSQL = "SELECT * FROM Trx_SegmentInfo_Main WITH (NOLOCK) " & _
                    "WHERE GroupCode = '" & gCompanyCode & "' AND ISNULL(SubGroupCode,0) = " & sEntityCode & " AND " & _
                    "      ISNULL(EntityCode,0) = " & sSubGroupCode & " AND " & _
-                   "      ISNULL(Fin_Period_Code,0) = '" & cboDetailPeriod.get_Text("Fin_Period_Code") & "' AND " & _
-                   "      Fin_SegmentInfoHeaderCode = '" & cboHeader.get_Text("Fin_SegmentInfoHeaderCode") & "'"
+                   "      ISNULL(Fin_Period_Code,0) = '" & cboDetailPeriod.Text("Fin_Period_Code") & "' AND " & _
+                   "      Fin_SegmentInfoHeaderCode = '" & cboHeader.Text("Fin_SegmentInfoHeaderCode") & "'"
             If sFinCode <> "" Then
                 sSQL = sSQL & " AND Fin_SegmentInfoMainCode <> '" & sFinCode & "'"
             End If
@@ -627,14 +627,14 @@ Public Class clsTrxAdditionalSegmentation
 
                 End If
 
-                If sOldFin_Period_Code <> cboDetailPeriod.get_Text("Fin_Period_Code") Then
+                If sOldFin_Period_Code <> cboDetailPeriod.Text("Fin_Period_Code") Then
                     If sComment <> "" Then
                         sComment = sComment & vbCrLf
                     End If
                     sComment = sComment & "Period has been change from """ & sOldFiscalPeriod & """ to """ & cboDetailPeriod.Text & """"
                 End If
 
-                If sOldFin_SegmentInfoHeaderCode <> cboHeader.get_Text("Fin_SegmentInfoHeaderCode") Then
+                If sOldFin_SegmentInfoHeaderCode <> cboHeader.Text("Fin_SegmentInfoHeaderCode") Then
                     If sComment <> "" Then
                         sComment = sComment & vbCrLf
                     End If
@@ -656,10 +656,10 @@ Public Class clsTrxAdditionalSegmentation
 
             'Assigning parameter values
             arParam(0).Value = gCompanyCode
-            arParam(1).Value = clsExtended.IsDBNumberNothing(cboInvestingCo.get_Text("FIn_Entity_Main_Code"))
-            arParam(2).Value = clsExtended.IsDBNumberNothing(cboEntity.get_Text("FIn_Entity_Main_Code"))
-            arParam(3).Value = cboDetailPeriod.get_Text("Fin_Period_Code")
-            arParam(4).Value = cboHeader.get_Text("Fin_SegmentInfoHeaderCode")
+            arParam(1).Value = clsExtended.IsDBNumberNothing(cboInvestingCo.Text("FIn_Entity_Main_Code"))
+            arParam(2).Value = clsExtended.IsDBNumberNothing(cboEntity.Text("FIn_Entity_Main_Code"))
+            arParam(3).Value = cboDetailPeriod.Text("Fin_Period_Code")
+            arParam(4).Value = cboHeader.Text("Fin_SegmentInfoHeaderCode")
 
             arParam(5).Value = chkIncludeSegment.Checked
             arParam(6).Value = txtRemarks.Text
@@ -822,14 +822,14 @@ Public Class clsTrxAdditionalSegmentation
                 Case 0
                     sQuerry = "SELECT Fin_SegmentInfoTranDescCode, TranDescCode AS Code, Description " & _
                               "FROM M_SegmentInfo_TranDesc WITH (NOLOCK) "
-                    sWhereclause = "WHERE GroupCode = '" & gCompanyCode & "' AND Fin_SegmentInfoHeaderCode = '" & cboHeader.get_Text("Fin_SegmentInfoHeaderCode") & "'"
+                    sWhereclause = "WHERE GroupCode = '" & gCompanyCode & "' AND Fin_SegmentInfoHeaderCode = '" & cboHeader.Text("Fin_SegmentInfoHeaderCode") & "'"
                     sReturnvalue = "Code"
                     dgDetailEntry.AddLookupData(dgDetailEntry.Columns.Item(ClickColumn).Tag, clsConnection.strConnection, sQuerry, sWhereclause, sReturnvalue, "", "ObreRix", "M_AdditionalSegmentDescription", True)
 
                 Case 1
                     sQuerry = "SELECT Fin_SegmentInfoTranDescCode, TranDescCode AS Code, Description " & _
                               "FROM M_SegmentInfo_TranDesc WITH (NOLOCK) "
-                    sWhereclause = "WHERE GroupCode = '" & gCompanyCode & "' AND Fin_SegmentInfoHeaderCode = '" & cboHeader.get_Text("Fin_SegmentInfoHeaderCode") & "'"
+                    sWhereclause = "WHERE GroupCode = '" & gCompanyCode & "' AND Fin_SegmentInfoHeaderCode = '" & cboHeader.Text("Fin_SegmentInfoHeaderCode") & "'"
                     sReturnvalue = "Description"
                     dgDetailEntry.AddLookupData(dgDetailEntry.Columns.Item(ClickColumn).Tag, clsConnection.strConnection, sQuerry, sWhereclause, sReturnvalue, "", "ObreRix", "M_AdditionalSegmentDescription", True)
 
@@ -1693,7 +1693,7 @@ Public Class clsTrxAdditionalSegmentation
                                "             INNER JOIN M_Industries WITH (NOLOCK) ON " & _
                                "             M_Industries.Fin_IndustriesCode = M_Entity_Details_Industries.Fin_IndustriesCode " & _
                                "        WHERE M_Entity_Main.Group_Code='" & gCompanyCode & "' AND " & _
-                               "              M_Entity_Main.Fin_Entity_Main_Code='" & cboInvestingCo.get_Text("FIn_Entity_Main_Code") & "' " & _
+                               "              M_Entity_Main.Fin_Entity_Main_Code='" & cboInvestingCo.Text("FIn_Entity_Main_Code") & "' " & _
                                "        UNION ALL " & _
                                "        SELECT M.Fin_IndustriesCode, M.Description, M.Fin_IndustriesCode, M.Fin_IndustriesCode, " & _
                                "               M.Description FROM M_Industries AS M WITH (NOLOCK) " & _
@@ -1723,7 +1723,7 @@ Public Class clsTrxAdditionalSegmentation
                                "     INNER JOIN M_Entity_Main WITH (NOLOCK) ON " & _
                                "     M_Entity_Details_Industries.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "WHERE M_Industries.GroupCode = '" & gCompanyCode & "' AND " & _
-                               "      M_Entity_Main.Fin_Entity_Main_Code ='" & cboEntity.get_Text("FIn_Entity_Main_Code") & "' " & _
+                               "      M_Entity_Main.Fin_Entity_Main_Code ='" & cboEntity.Text("FIn_Entity_Main_Code") & "' " & _
                                "UNION ALL " & _
                                "SELECT Fin_IndustriesCode, Description FROM M_Industries WITH (NOLOCK) WHERE Fin_IndustriesCode = (SELECT AdjustmentIndustry FROM M_GroupProfile_Extra WITH (NOLOCK) " & _
                                "                            WHERE GroupCode = '" & gCompanyCode & "') " & _
@@ -1747,7 +1747,7 @@ Public Class clsTrxAdditionalSegmentation
                                "             AA.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "             INNER JOIN M_Country C WITH (NOLOCK) ON C.Fin_CountryCode = AA.Fin_CountryCode " & _
                                "        WHERE M_Entity_Main.Group_Code= '" & gCompanyCode & "' AND " & _
-                               "              M_Entity_Main.Fin_Entity_Main_Code='" & cboInvestingCo.get_Text("FIn_Entity_Main_Code") & "' " & _
+                               "              M_Entity_Main.Fin_Entity_Main_Code='" & cboInvestingCo.Text("FIn_Entity_Main_Code") & "' " & _
                                "        UNION ALL " & _
                                "        SELECT Fin_CountryCode, Description, Fin_CountryCode, Fin_CountryCode, Description " & _
                                "        FROM M_Country WITH (NOLOCK) " & _
@@ -1776,7 +1776,7 @@ Public Class clsTrxAdditionalSegmentation
                                "     INNER JOIN M_Entity_Main WITH (NOLOCK) ON " & _
                                "     M_Entity_Details_Country_Location.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "WHERE M_Entity_Main.Group_Code='" & gCompanyCode & "' AND " & _
-                               "      M_Entity_Main.Fin_Entity_Main_Code ='" & cboEntity.get_Text("FIn_Entity_Main_Code") & "' " & _
+                               "      M_Entity_Main.Fin_Entity_Main_Code ='" & cboEntity.Text("FIn_Entity_Main_Code") & "' " & _
                                "UNION ALL " & _
                                "SELECT Fin_CountryCode, Description FROM M_Country WITH (NOLOCK) WHERE Fin_CountryCode = (SELECT AdjustmentCountry FROM M_GroupProfile_Extra WITH (NOLOCK) " & _
                                "                         WHERE GroupCode = '" & gCompanyCode & "') " & _
@@ -1799,7 +1799,7 @@ Public Class clsTrxAdditionalSegmentation
                                "             AA.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "             INNER JOIN M_Country C WITH (NOLOCK) ON C.Fin_CountryCode = AA.Fin_CountryCode " & _
                                "        WHERE M_Entity_Main.Group_Code='" & gCompanyCode & "' AND " & _
-                               "              M_Entity_Main.Fin_Entity_Main_Code='" & cboInvestingCo.get_Text("FIn_Entity_Main_Code") & "' " & _
+                               "              M_Entity_Main.Fin_Entity_Main_Code='" & cboInvestingCo.Text("FIn_Entity_Main_Code") & "' " & _
                                "        UNION ALL " & _
                                "        SELECT Fin_CountryCode, Description, Fin_CountryCode, Fin_CountryCode, Description " & _
                                "        FROM M_Country WITH (NOLOCK) " & _
@@ -1829,7 +1829,7 @@ Public Class clsTrxAdditionalSegmentation
                                "     INNER JOIN M_Entity_Main WITH (NOLOCK) ON " & _
                                "     M_Entity_Details_Country_Assets.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "WHERE M_Entity_Main.Group_Code='" & gCompanyCode & "' AND " & _
-                               "      M_Entity_Main.Fin_Entity_Main_Code ='" & cboEntity.get_Text("FIn_Entity_Main_Code") & "' " & _
+                               "      M_Entity_Main.Fin_Entity_Main_Code ='" & cboEntity.Text("FIn_Entity_Main_Code") & "' " & _
                                "UNION ALL " & _
                                "SELECT Fin_CountryCode, Description FROM M_Country WITH (NOLOCK) WHERE Fin_CountryCode = (SELECT AdjustmentCountry FROM M_GroupProfile_Extra WITH (NOLOCK) " & _
                                "                         WHERE GroupCode = '" & gCompanyCode & "') " & _

@@ -38,7 +38,7 @@ Public Class clsTrxCOAImportTBCountryAssets
     ''' Returns False when the code or description is empty. The empty checks do not stop the loop,
     ''' so the balance check still runs after them.
     ''' </summary>
-    Public Function gf_Validate(ByRef sCode As String, ByRef sDesc As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef sFDebit As String, ByRef sFCredit As String) As Boolean
+    Public Overloads Function gf_Validate(ByRef sCode As String, ByRef sDesc As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef sFDebit As String, ByRef sFCredit As String) As Boolean
         Try
             gf_Validate = True
             Dim i As Integer
@@ -87,7 +87,7 @@ Public Class clsTrxCOAImportTBCountryAssets
         End Try
     End Function
 
-    Public Function gf_RetrieveRecord(ByRef sImportCode As String, ByRef sType As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef FinCOACode As String, ByRef FinPeriodCode As String, Optional ByRef subEntityCode As String = "", Optional ByRef sRate As Double = 0.0, Optional ByRef TBType As String = "", Optional ByRef sForexDebit As Double = 0.0, Optional ByRef sForexCredit As Double = 0.0) As System.Data.DataSet
+    Public Overloads Function gf_RetrieveRecord(ByRef sImportCode As String, ByRef sType As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef FinCOACode As String, ByRef FinPeriodCode As String, Optional ByRef subEntityCode As String = "", Optional ByRef sRate As Double = 0.0, Optional ByRef TBType As String = "", Optional ByRef sForexDebit As Double = 0.0, Optional ByRef sForexCredit As Double = 0.0) As System.Data.DataSet
         Try
             ' An unknown sType returns Nothing. "Balance" also returns Nothing and hands its
             ' results back through the ByRef arguments.
@@ -272,7 +272,7 @@ Public Class clsTrxCOAImportTBCountryAssets
         End Try
     End Function
 
-    Public Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
             Call SaveSummaryRecord(sImportCode, dgvDetails)
         Catch ex As Exception

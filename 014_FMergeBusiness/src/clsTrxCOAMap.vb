@@ -34,7 +34,7 @@ Public Class clsTrxCOAMap
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp) As Boolean
         Try
             ' The group lookup lists only entities of the current company flagged IsGroup. The
             ' entity lookup below lists every entity of the company, sorted by description.
@@ -65,7 +65,7 @@ Public Class clsTrxCOAMap
     ''' Rebuilds the grid from scratch on each call. Rows come only from mappings that also have an
     ''' imported trial-balance row for the same entity, subgroup and company.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvCOAMapResult As FMerge_DataGridViewEntry, ByRef cboGroup As FMerge_LookUp, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvCOAMapResult As FMerge_DataGridViewEntry, ByRef cboGroup As FMerge_LookUp, _
                            ByRef cboEntity As FMerge_LookUp) As Boolean
         Try
             Dim sQuery As String, dtCoa As DataTable, dsResult As New DataSet, column As DataGridViewColumn
@@ -173,7 +173,7 @@ Public Class clsTrxCOAMap
     ''' <summary>
     ''' Saves the mapped COA code of every grid row through Finproc_Trx_COAMapUpdate.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef cboSubGroup As FMerge_LookUp, _
+    Public Overloads Function gf_SaveRecord(ByRef cboSubGroup As FMerge_LookUp, _
                                     ByVal cboEntity As FMerge_LookUp, _
                                     ByRef dgvCOAMapResult As FMerge_DataGridViewEntry, _
                                     ByRef sFormName As String) As Boolean
@@ -224,7 +224,7 @@ Public Class clsTrxCOAMap
     ''' Checks the rate and the mapping rules. Returns False on any failed check, and also on an
     ''' exception, since it is caught without a result being set.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtCurRate As FMerge_NumberBox, ByRef dgvCOAMapResult As FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtCurRate As FMerge_NumberBox, ByRef dgvCOAMapResult As FMerge_DataGridViewEntry) As Boolean
         Try
             Dim i As Integer
             Dim PlesValue As Integer, iCur As Integer, iCurPre As Integer

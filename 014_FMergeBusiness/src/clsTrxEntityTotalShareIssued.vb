@@ -36,7 +36,7 @@ Public Class clsTrxEntityTotalShareIssued
     ''' procedure, the lock on the picked date, then the lock on the saved row. Returns False on the
     ''' first blocking failure or on any error.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtTotalShare As DrateTix.FMerge_NumberBox, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef dtpTrxDate As System.Windows.Forms.DateTimePicker, ByRef sEntityHistoryCode As String, ByRef PrevTrxDate As Date, ByRef PrevEntity As Integer, ByRef PrevTotalShare As Decimal) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtTotalShare As DrateTix.FMerge_NumberBox, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef dtpTrxDate As System.Windows.Forms.DateTimePicker, ByRef sEntityHistoryCode As String, ByRef PrevTrxDate As Date, ByRef PrevEntity As Integer, ByRef PrevTotalShare As Decimal) As Boolean
         Try
             Dim dsDataset As DataSet
             Dim strSQL As String
@@ -108,7 +108,7 @@ Public Class clsTrxEntityTotalShareIssued
     End Function
 
 
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtTotalShare As DrateTix.FMerge_NumberBox, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef dtpTrxDate As System.Windows.Forms.DateTimePicker, ByRef sEntityHistoryCode As String, ByRef sType As String) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtTotalShare As DrateTix.FMerge_NumberBox, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef dtpTrxDate As System.Windows.Forms.DateTimePicker, ByRef sEntityHistoryCode As String, ByRef sType As String) As Boolean
         Try
             gf_Validate = True
 
@@ -204,7 +204,7 @@ Public Class clsTrxEntityTotalShareIssued
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
             ' Declare variable
             Dim strSQL As String
@@ -265,7 +265,7 @@ Public Class clsTrxEntityTotalShareIssued
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridViewEntry, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridViewEntry, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
             ' Declare variable
             Dim strSQL As String
@@ -328,7 +328,7 @@ Public Class clsTrxEntityTotalShareIssued
             gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
-    Public Function gf_DeleteRecord(ByRef sEntityHistoryCode As String, ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtTotalShare As DrateTix.FMerge_NumberBox, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef dtpTrxDate As System.Windows.Forms.DateTimePicker, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_DeleteRecord(ByRef sEntityHistoryCode As String, ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtTotalShare As DrateTix.FMerge_NumberBox, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef dtpTrxDate As System.Windows.Forms.DateTimePicker, ByRef sFormName As String) As Boolean
         Try
             Dim strStoreProc As String
             Dim spInvestingCompanyCode As SqlParameter
@@ -406,7 +406,7 @@ Public Class clsTrxEntityTotalShareIssued
     End Function
 
 
-    Public Function gf_SaveRecord(ByRef sEntityHistoryCode As String, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef txtTotalShare As DrateTix.FMerge_NumberBox, ByRef dtpTrxDate As System.Windows.Forms.DateTimePicker, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef sEntityHistoryCode As String, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef txtTotalShare As DrateTix.FMerge_NumberBox, ByRef dtpTrxDate As System.Windows.Forms.DateTimePicker, ByRef sFormName As String) As Boolean
         Try
             Dim strStoreProc As String
             Dim strSQlAuditTrail As String

@@ -39,7 +39,7 @@ Public Class clsTrxGoodwillSchedule : Inherits clsData
     Public Overrides Function gf_IntializeForm() As Boolean
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, _
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, _
                                      ByRef dgDetailEntry As FMerge_DataGridViewEntry, ByRef cboEntity As FMerge_LookUp, _
                                      ByRef cboType As FMerge_LookUp) As Boolean
         Dim dsIntialize As DataSet
@@ -202,7 +202,7 @@ Public Class clsTrxGoodwillSchedule : Inherits clsData
 
     End Function
 
-    Public Function gf_Validate(ByRef dgvDetails As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_Validate(ByRef dgvDetails As FMerge_DataGridViewEntry, _
                                 ByRef numPercentage As FMerge_NumberBox, _
                                 ByRef cboType As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
                                 ByRef ErrorProvider As ErrorProvider, _
@@ -391,7 +391,7 @@ Public Class clsTrxGoodwillSchedule : Inherits clsData
 
     End Function
 
-    Public Function gf_RetrieveRecord(ByRef sFinGoodwillCode As Integer, ByRef dgDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinGoodwillCode As Integer, ByRef dgDetail As DrateTix.FMerge_DataGridViewEntry, _
                                     ByRef cboEntity As FMerge_LookUp, ByRef cboType As FMerge_LookUp, _
                                     ByRef dtDate As DateTimePicker, ByRef txtRemarks As FMerge_TextBox, _
                                     ByRef chkHistorical As CheckBox, ByRef numPercentage As FMerge_NumberBox, _

@@ -216,7 +216,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
     ''' This runs the query and binds the first result table. Keys and codes stay in the bound
     ''' table as hidden columns, so the screen can still read them from the selected row.
     ''' </summary>
-    Private Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef sSQL As String) As Boolean
+    Private Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef sSQL As String) As Boolean
         Dim dsSummary As DataSet
         Dim dtbSummary As DataTable
         Try

@@ -13,7 +13,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
     ''' False after any exception has been reported; controls filled before the failure keep their
     ''' new values.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sFinGoodwillCode As Int32, ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinGoodwillCode As Int32, ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, _
                                       ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboType As DrateTix.FMerge_LookUp, _
                                       ByRef txtLocalInvestment As DrateTix.FMerge_NumberBox, ByRef cboGoodwill As DrateTix.FMerge_LookUp, _
                                       ByRef cboMI As DrateTix.FMerge_LookUp, ByRef cboMIEx As DrateTix.FMerge_LookUp, ByRef cboEx As DrateTix.FMerge_LookUp, _
@@ -86,7 +86,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
             numOtherGoodwill.Text = Format(dblReserveConsolidation, FinmergeIntegerFormat)
             ' Every branch below keys off the code read back from cboType, not the row itself. If
             ' no header row was found, this is whatever cboType already held.
-            GoodwillType = cboType.get_Text("code")
+            GoodwillType = cboType.Text("code")
             ' Second read, from the detail record for the same code. Only its first row is used,
             ' and it is skipped entirely when no table or row comes back.
             objDs = gf_RetrieveRecord(sFinGoodwillCode)

@@ -73,7 +73,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
     ''' Checks run in a fixed order and stop at the first failure, so only one error icon shows
     ''' at a time. Clearing the provider first drops icons left from an earlier attempt.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                ByRef cboType As DrateTix.FMerge_LookUp, _
                                 ByRef cboPerentageShareHolding As DrateTix.FMerge_LookUp, _
@@ -200,7 +200,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
     ''' The tab is switched so the flagged control is visible. Text made only of spaces counts
     ''' as empty.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                               ByRef cboAccountCodeLookUp As DrateTix.FMerge_LookUp, ByRef TabDetails As System.Windows.Forms.TabControl, ByRef sTabPageName As String) As Boolean
         Try
             ErrorProvider.Clear()

@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 
 Partial Public Class clsTrxInterco
     Inherits clsData
-    Public Function gf_SaveRecord(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, _
                                   ByRef dgCOAJournal As DrateTix.FMerge_DataGridViewEntry, _
                                   ByRef dgCOASelect As DrateTix.FMerge_DataGridViewEntry, _
                                   ByRef sInterCoCode As String, ByRef txtIntercoDesc As DrateTix.FMerge_TextBox, _

@@ -148,7 +148,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
     ''' the current period, and sets up the queries behind each lookup. Errors are handed to
     ''' gclsError rather than rethrown.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext,
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext,
                                      ByRef cboEntity As DrateTix.FMerge_LookUp,
                                      ByRef cboType As DrateTix.FMerge_LookUp,
                                      ByRef cboMI As DrateTix.FMerge_LookUp,

@@ -42,7 +42,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
     ''' Checks the header fields in order: entity, type, aggregate code, then year lock on the date
     ''' and on the saved record. It stops at the first failure and marks only that control.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboType As DrateTix.FMerge_LookUp, ByRef txtAggregateCode2 As DrateTix.FMerge_TextBox, ByRef dtpDate As DateTimePicker, ByRef sFinCode As String) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboType As DrateTix.FMerge_LookUp, ByRef txtAggregateCode2 As DrateTix.FMerge_TextBox, ByRef dtpDate As DateTimePicker, ByRef sFinCode As String) As Boolean
         Dim gsErrorMsg As String
         Try
             ErrorProvider.Clear()
@@ -126,7 +126,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
     ''' Checks the journal rows and the result grid, then the fields that only some types use. Each
     ''' failure switches to the tab that holds the field.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboType As DrateTix.FMerge_LookUp, ByRef TabDetails As System.Windows.Forms.TabControl, ByRef dgTB As DrateTix.FMerge_DataGridViewEntry, ByRef dtpDate As DateTimePicker, ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, ByRef cboMI As DrateTix.FMerge_LookUp, ByRef txtRatioFrom As DrateTix.FMerge_NumberBox, ByRef txtRatioTo As DrateTix.FMerge_NumberBox, ByRef cboGoodwill As DrateTix.FMerge_LookUp, ByRef cboInvestmentAssociates As DrateTix.FMerge_LookUp, ByRef cboInvestmentDeemed As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboType As DrateTix.FMerge_LookUp, ByRef TabDetails As System.Windows.Forms.TabControl, ByRef dgTB As DrateTix.FMerge_DataGridViewEntry, ByRef dtpDate As DateTimePicker, ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, ByRef cboMI As DrateTix.FMerge_LookUp, ByRef txtRatioFrom As DrateTix.FMerge_NumberBox, ByRef txtRatioTo As DrateTix.FMerge_NumberBox, ByRef cboGoodwill As DrateTix.FMerge_LookUp, ByRef cboInvestmentAssociates As DrateTix.FMerge_LookUp, ByRef cboInvestmentDeemed As DrateTix.FMerge_LookUp) As Boolean
         Dim i, iErr As Integer
         Dim sType As String
         Try
@@ -220,7 +220,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
     ''' <summary>
     ''' A ratio of 0 is rejected on either side.
     ''' </summary>
-    Private Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtRatioFrom As DrateTix.FMerge_NumberBox, ByRef txtRatioTo As DrateTix.FMerge_NumberBox, ByRef TabDetails As System.Windows.Forms.TabControl) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtRatioFrom As DrateTix.FMerge_NumberBox, ByRef txtRatioTo As DrateTix.FMerge_NumberBox, ByRef TabDetails As System.Windows.Forms.TabControl) As Boolean
         Try
             ErrorProvider.Clear()
             If IsDBNumberNull(txtRatioFrom.Text) = 0 Then
@@ -243,7 +243,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
     ''' <summary>
     ''' The ratio check runs first. Then both account lookups must be chosen.
     ''' </summary>
-    Private Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtRatioFrom As DrateTix.FMerge_NumberBox, ByRef txtRatioTo As DrateTix.FMerge_NumberBox, ByRef cboGoodwill As DrateTix.FMerge_LookUp, ByRef cboInvestmentAssociates As DrateTix.FMerge_LookUp, ByRef TabDetails As System.Windows.Forms.TabControl) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtRatioFrom As DrateTix.FMerge_NumberBox, ByRef txtRatioTo As DrateTix.FMerge_NumberBox, ByRef cboGoodwill As DrateTix.FMerge_LookUp, ByRef cboInvestmentAssociates As DrateTix.FMerge_LookUp, ByRef TabDetails As System.Windows.Forms.TabControl) As Boolean
         Try
             ErrorProvider.Clear()
             If gf_Validate(ErrorProvider, txtRatioFrom, txtRatioTo, TabDetails) = False Then

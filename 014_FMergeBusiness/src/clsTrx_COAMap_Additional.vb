@@ -36,7 +36,7 @@ Public Class clsTrx_COAMap_Additional
 #End Region 'Object Creation
 
 #Region " Database Access Function "
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef cboCOALevel4 As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef cboCOALevel4 As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
             Dim prmGroupCode As SqlParameter
             Dim _ds As DataSet
@@ -95,7 +95,7 @@ Public Class clsTrx_COAMap_Additional
             gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
-    Public Function gf_SaveRecord(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef txtAccountCode As DrateTix.FMerge_TextBox _
+    Public Overloads Function gf_SaveRecord(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef txtAccountCode As DrateTix.FMerge_TextBox _
                                   , ByRef txtDescription As DrateTix.FMerge_TextBox, ByVal cboLevel4AccountCode As DrateTix.FMerge_LookUp _
                                   , ByRef dgvCountry As DrateTix.FMerge_DataGridView, ByRef dgvCustomerLocation As DrateTix.FMerge_DataGridView, ByRef dgvIndustry As DrateTix.FMerge_DataGridView) As Boolean
         Try
@@ -193,7 +193,7 @@ Public Class clsTrx_COAMap_Additional
             gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
-    Public Function gf_Validate(ByRef ErrorProvider As Windows.Forms.ErrorProvider, ByRef txtAccountCode As DrateTix.FMerge_TextBox, ByRef txtDescription As DrateTix.FMerge_TextBox, ByRef cboLevel4AccountCode As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As Windows.Forms.ErrorProvider, ByRef txtAccountCode As DrateTix.FMerge_TextBox, ByRef txtDescription As DrateTix.FMerge_TextBox, ByRef cboLevel4AccountCode As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
             Dim _strSQLSTring As String
             Dim _ds As DataSet
@@ -257,7 +257,7 @@ Public Class clsTrx_COAMap_Additional
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboFilterEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFilterEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
             With cboFilterEntity
                 .ConnectionString = strConnection
@@ -272,7 +272,7 @@ Public Class clsTrx_COAMap_Additional
 
         End Try
     End Function
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef cboFilterEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef cboFilterEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
             Dim dt As DataTable
             dgvSummary.chkFilterBy.Checked = True

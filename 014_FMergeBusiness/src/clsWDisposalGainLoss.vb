@@ -246,7 +246,7 @@ Partial Public Class clsWDisposalGainLoss
                 ' the account changes. Single quotes in that value are doubled so an apostrophe
                 ' stays inside the SQL literal.
                 .WhereClause = "WHERE A.GroupCode = '" & gCompanyCode & "' AND " & _
-                    "      Fin_COA_Code = '" & Replace(cboCOA.get_Text("Fin_COA_Code"), "'", "''") & "' AND TransType = 'ReClass'"
+                    "      Fin_COA_Code = '" & Replace(cboCOA.Text("Fin_COA_Code"), "'", "''") & "' AND TransType = 'ReClass'"
                 .ReturnValue = "Description"
             End With
 

@@ -53,7 +53,7 @@ Public Class clsWGoodwill
     ''' entity list leaves out EntityTypeCode '5'. Both lists are joined to Trx_Entity_History, so
     ''' only entities with a history row appear.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
                                      ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
         ' This copies the year type once, at initialization. A later change to
         ' gTransactionYearType does not update the label or this field.
@@ -90,7 +90,7 @@ Public Class clsWGoodwill
     ''' The goodwill and exchange reserve account lookups share one query and differ only in the
     ''' level-one code, '10' for goodwill and '55' for exchange reserve.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboGoodwill As FMerge_LookUp, ByRef cboExchangeReserve As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboGoodwill As FMerge_LookUp, ByRef cboExchangeReserve As FMerge_LookUp) As Boolean
         Try
 
             ' Goodwill COA
@@ -132,7 +132,7 @@ Public Class clsWGoodwill
     ''' as by Name, so column order and names must not change. The acquisition grid locks account,
     ''' description, debit and credit, but TB amounts and Rate stay editable.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgDetail As FMerge_DataGridViewEntry, ByRef sType As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgDetail As FMerge_DataGridViewEntry, ByRef sType As String) As Boolean
         Try
             With dgDetail
                 .Rows.Clear()
@@ -250,7 +250,7 @@ Public Class clsWGoodwill
     ''' the chosen entity and period. The grid is cleared and rebuilt first, so earlier rows never
     ''' remain.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgAcquisition As FMerge_DataGridViewEntry, ByRef cboEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgAcquisition As FMerge_DataGridViewEntry, ByRef cboEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp) As Boolean
         Try
 
             ' Initialize the goodwill datagrid
@@ -411,7 +411,7 @@ Public Class clsWGoodwill
     ''' Reads the previous goodwill for the entity, investing company and period through the output
     ''' parameter of Movement_Goodwill_ExchangedReserve.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef txtPreviousGoodwill As FMerge_NumberBox, ByRef txtTotalGoodwill As FMerge_NumberBox, ByRef cboEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef txtPreviousGoodwill As FMerge_NumberBox, ByRef txtTotalGoodwill As FMerge_NumberBox, ByRef cboEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp) As Boolean
 
         Try
             gf_RetrieveRecord = True
@@ -630,7 +630,7 @@ Public Class clsWGoodwill
     ''' only rule errors are found, so callers must test iCheck. iCheck is ByRef and is never reset
     ''' here, so it keeps counting from the caller's value.
     ''' </summary>
-    Public Function gf_Validate(ByRef dgDetail As FMerge_DataGridViewEntry, ByRef iCheck As Integer) As Boolean
+    Public Overloads Function gf_Validate(ByRef dgDetail As FMerge_DataGridViewEntry, ByRef iCheck As Integer) As Boolean
         Try
             gf_Validate = True
 
@@ -685,7 +685,7 @@ Public Class clsWGoodwill
     ''' the last row. Example: with 3 rows, a blank row at index 1 fails and a blank row at index 2
     ''' passes. A grid of one blank row always fails.
     ''' </summary>
-    Public Function gf_Validate(ByRef dgDetail As FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_Validate(ByRef dgDetail As FMerge_DataGridViewEntry) As Boolean
         Try
             gf_Validate = True
 
@@ -1167,7 +1167,7 @@ Public Class clsWGoodwill
     ''' investing company name. Each key is stored both in a hidden column and in the Tag of the
     ''' visible name column, which is what validation and saving read.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp) As Boolean
         Try
 
             Dim ds As DataSet
@@ -1348,7 +1348,7 @@ Public Class clsWGoodwill
         End Try
     End Sub
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As FMerge_LookUp, ByRef dgvDetail As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As FMerge_LookUp, ByRef dgvDetail As FMerge_DataGridViewEntry, _
                                 ByRef cboBatch As FMerge_LookUp, ByRef txtAggregateCode As FMerge_TextBox, Optional ByVal sType As String = "Save") As Boolean
         Try
 
@@ -1501,7 +1501,7 @@ Public Class clsWGoodwill
     ''' batch name are deleted, then every selected grid row is inserted. Any failure, including a
     ''' failed audit insert, rolls back both steps.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, _
                     ByRef txtAggregate As FMerge_TextBox, ByRef sFormName As String) As Boolean
         Try
             Dim ihcoGroupCode As SqlParameter
@@ -1659,7 +1659,7 @@ Public Class clsWGoodwill
     ''' alone. Otherwise, a found batch rebuilds the grid, resets the four checkboxes and fills the
     ''' matching rows. A missing batch sets bInitializeForm to False and leaves the grid as it was.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef txtAggregate As FMerge_TextBox, ByRef chkAmortised As CheckBox, ByRef chkWrittenOff As CheckBox, ByRef chkShowAll As CheckBox, ByRef bInitializeForm As Boolean, ByRef chkAll As CheckBox, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef txtAggregate As FMerge_TextBox, ByRef chkAmortised As CheckBox, ByRef chkWrittenOff As CheckBox, ByRef chkShowAll As CheckBox, ByRef bInitializeForm As Boolean, ByRef chkAll As CheckBox, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
         Try
             gf_RetrieveRecord = True
             Dim dsCopyGoodwill As DataSet
@@ -1788,7 +1788,7 @@ Public Class clsWGoodwill
     ''' Preselects the group's default exchange reserve account, stored as ExDifference in the group
     ''' profile. If the group has no profile row, the lookup is left as it was.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef cboExchangeReserve As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef cboExchangeReserve As FMerge_LookUp) As Boolean
 
         Dim strSQL As String
         Dim dsExchangeReserve As DataSet
@@ -1823,7 +1823,7 @@ Public Class clsWGoodwill
     ''' pre-acquisition or disposal TB imports in the selected period window. The first hit stops
     ''' the check.
     ''' </summary>
-    Public Function gf_Validate(ByRef cboPeriod As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef iRowIndex As Integer) As Boolean
+    Public Overloads Function gf_Validate(ByRef cboPeriod As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef iRowIndex As Integer) As Boolean
         Try
 
             gf_Validate = True
@@ -2064,7 +2064,7 @@ Public Class clsWGoodwill
     ''' Details are deleted before the main record, so no detail row is left pointing at a removed
     ''' main row. Both deletes use the same key.
     ''' </summary>
-    Private Function gf_DeleteRecord(ByRef sFinGoodwillExchangeCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry, _
+    Private Overloads Function gf_DeleteRecord(ByRef sFinGoodwillExchangeCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry, _
                                          ByRef iRowIndex As Integer, _
                                          Optional ByRef blnCheckBatch As Boolean = False) As Boolean
         Try

@@ -269,7 +269,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboNCIIS.assemblyName = "ObreRix"
         Me.cboNCIIS.BackColor = System.Drawing.Color.Transparent
         Me.cboNCIIS.ConnectionString = Nothing
-        Me.cboNCIIS.DataType = DrateTix.FMerge_LookUp.intDataType.gpStringType
+        Me.cboNCIIS.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNCIIS.DecimalPoint = 0
         Me.cboNCIIS.IncludeField = Nothing
         Me.cboNCIIS.IncludeID = False
@@ -278,7 +278,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboNCIIS.MaxLength = Nothing
         Me.cboNCIIS.Name = "cboNCIIS"
         Me.cboNCIIS.OrderBy = Nothing
-        Me.cboNCIIS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.gpFMergeData
+        Me.cboNCIIS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNCIIS.ReturnValue = Nothing
         Me.cboNCIIS.RowsPerPage = 0
         Me.cboNCIIS.SetQuerry = Nothing
@@ -295,7 +295,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboNCIBS.assemblyName = "ObreRix"
         Me.cboNCIBS.BackColor = System.Drawing.Color.Transparent
         Me.cboNCIBS.ConnectionString = Nothing
-        Me.cboNCIBS.DataType = DrateTix.FMerge_LookUp.intDataType.gpStringType
+        Me.cboNCIBS.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNCIBS.DecimalPoint = 0
         Me.cboNCIBS.IncludeField = Nothing
         Me.cboNCIBS.IncludeID = False
@@ -304,7 +304,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboNCIBS.MaxLength = Nothing
         Me.cboNCIBS.Name = "cboNCIBS"
         Me.cboNCIBS.OrderBy = Nothing
-        Me.cboNCIBS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.gpFMergeData
+        Me.cboNCIBS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNCIBS.ReturnValue = Nothing
         Me.cboNCIBS.RowsPerPage = 0
         Me.cboNCIBS.SetQuerry = Nothing
@@ -343,7 +343,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboTaxExp.assemblyName = "ObreRix"
         Me.cboTaxExp.BackColor = System.Drawing.Color.Transparent
         Me.cboTaxExp.ConnectionString = Nothing
-        Me.cboTaxExp.DataType = DrateTix.FMerge_LookUp.intDataType.gpStringType
+        Me.cboTaxExp.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTaxExp.DecimalPoint = 0
         Me.cboTaxExp.IncludeField = Nothing
         Me.cboTaxExp.IncludeID = False
@@ -352,7 +352,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboTaxExp.MaxLength = Nothing
         Me.cboTaxExp.Name = "cboTaxExp"
         Me.cboTaxExp.OrderBy = Nothing
-        Me.cboTaxExp.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.gpFMergeData
+        Me.cboTaxExp.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTaxExp.ReturnValue = Nothing
         Me.cboTaxExp.RowsPerPage = 0
         Me.cboTaxExp.SetQuerry = Nothing
@@ -369,7 +369,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboDeferTax.assemblyName = "ObreRix"
         Me.cboDeferTax.BackColor = System.Drawing.Color.Transparent
         Me.cboDeferTax.ConnectionString = Nothing
-        Me.cboDeferTax.DataType = DrateTix.FMerge_LookUp.intDataType.gpStringType
+        Me.cboDeferTax.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDeferTax.DecimalPoint = 0
         Me.cboDeferTax.IncludeField = Nothing
         Me.cboDeferTax.IncludeID = False
@@ -378,7 +378,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboDeferTax.MaxLength = Nothing
         Me.cboDeferTax.Name = "cboDeferTax"
         Me.cboDeferTax.OrderBy = Nothing
-        Me.cboDeferTax.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.gpFMergeData
+        Me.cboDeferTax.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDeferTax.ReturnValue = Nothing
         Me.cboDeferTax.RowsPerPage = 0
         Me.cboDeferTax.SetQuerry = Nothing
@@ -395,7 +395,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboUnrealProf.assemblyName = "ObreRix"
         Me.cboUnrealProf.BackColor = System.Drawing.Color.Transparent
         Me.cboUnrealProf.ConnectionString = Nothing
-        Me.cboUnrealProf.DataType = DrateTix.FMerge_LookUp.intDataType.gpStringType
+        Me.cboUnrealProf.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboUnrealProf.DecimalPoint = 0
         Me.cboUnrealProf.IncludeField = Nothing
         Me.cboUnrealProf.IncludeID = False
@@ -404,7 +404,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboUnrealProf.MaxLength = Nothing
         Me.cboUnrealProf.Name = "cboUnrealProf"
         Me.cboUnrealProf.OrderBy = Nothing
-        Me.cboUnrealProf.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.gpFMergeData
+        Me.cboUnrealProf.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboUnrealProf.ReturnValue = Nothing
         Me.cboUnrealProf.RowsPerPage = 0
         Me.cboUnrealProf.SetQuerry = Nothing
@@ -441,7 +441,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboInventory.assemblyName = "ObreRix"
         Me.cboInventory.BackColor = System.Drawing.Color.Transparent
         Me.cboInventory.ConnectionString = Nothing
-        Me.cboInventory.DataType = DrateTix.FMerge_LookUp.intDataType.gpStringType
+        Me.cboInventory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInventory.DecimalPoint = 0
         Me.cboInventory.IncludeField = Nothing
         Me.cboInventory.IncludeID = False
@@ -450,7 +450,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboInventory.MaxLength = Nothing
         Me.cboInventory.Name = "cboInventory"
         Me.cboInventory.OrderBy = Nothing
-        Me.cboInventory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.gpFMergeData
+        Me.cboInventory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInventory.ReturnValue = Nothing
         Me.cboInventory.RowsPerPage = 0
         Me.cboInventory.SetQuerry = Nothing
@@ -467,7 +467,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboPurchase.assemblyName = "ObreRix"
         Me.cboPurchase.BackColor = System.Drawing.Color.Transparent
         Me.cboPurchase.ConnectionString = Nothing
-        Me.cboPurchase.DataType = DrateTix.FMerge_LookUp.intDataType.gpStringType
+        Me.cboPurchase.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPurchase.DecimalPoint = 0
         Me.cboPurchase.IncludeField = Nothing
         Me.cboPurchase.IncludeID = False
@@ -476,7 +476,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboPurchase.MaxLength = Nothing
         Me.cboPurchase.Name = "cboPurchase"
         Me.cboPurchase.OrderBy = Nothing
-        Me.cboPurchase.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.gpFMergeData
+        Me.cboPurchase.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPurchase.ReturnValue = Nothing
         Me.cboPurchase.RowsPerPage = 0
         Me.cboPurchase.SetQuerry = Nothing
@@ -503,7 +503,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboSales.assemblyName = "ObreRix"
         Me.cboSales.BackColor = System.Drawing.Color.Transparent
         Me.cboSales.ConnectionString = Nothing
-        Me.cboSales.DataType = DrateTix.FMerge_LookUp.intDataType.gpStringType
+        Me.cboSales.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSales.DecimalPoint = 0
         Me.cboSales.IncludeField = Nothing
         Me.cboSales.IncludeID = False
@@ -512,7 +512,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         Me.cboSales.MaxLength = Nothing
         Me.cboSales.Name = "cboSales"
         Me.cboSales.OrderBy = Nothing
-        Me.cboSales.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.gpFMergeData
+        Me.cboSales.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSales.ReturnValue = Nothing
         Me.cboSales.RowsPerPage = 0
         Me.cboSales.SetQuerry = Nothing
@@ -694,7 +694,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         '
         'txtDesc
         '
-        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.gpStringType
+        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDesc.Location = New System.Drawing.Point(145, 91)
         Me.txtDesc.MaxLength = 100
         Me.txtDesc.Name = "txtDesc"
@@ -714,7 +714,7 @@ Partial Class M_AdvInterCo_Stock_Setup
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.gpStringType
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(145, 66)
         Me.txtCode.MaxLength = 20
         Me.txtCode.Name = "txtCode"

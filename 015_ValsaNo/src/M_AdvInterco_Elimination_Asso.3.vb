@@ -11,7 +11,7 @@ Imports System.IO
 Imports Microsoft.Office.Interop
 
 Partial Public Class M_AdvInterco_Elimination_Asso
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     ' Flag to indicate the close form button was clicked
 

@@ -4,7 +4,7 @@ Imports FMergeBusiness.clsExtended
 #End Region 'Imports
 
 Partial Public Class M_AdvInterco_Elimination_Asso
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Decalre"
 #End Region

@@ -1,5 +1,5 @@
 Partial Class M_AdvInterco_Elimination_Asso
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -200,7 +200,7 @@ Partial Class M_AdvInterco_Elimination_Asso
         Me.cboAggregate.assemblyName = "ObreRix"
         Me.cboAggregate.BackColor = System.Drawing.Color.Transparent
         Me.cboAggregate.ConnectionString = Nothing
-        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAggregate.DecimalPoint = 0
         Me.cboAggregate.IncludeField = Nothing
         Me.cboAggregate.IncludeID = False
@@ -209,7 +209,7 @@ Partial Class M_AdvInterco_Elimination_Asso
         Me.cboAggregate.MaxLength = Nothing
         Me.cboAggregate.Name = "cboAggregate"
         Me.cboAggregate.OrderBy = Nothing
-        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Type1
+        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAggregate.ReturnValue = Nothing
         Me.cboAggregate.RowsPerPage = 0
         Me.cboAggregate.SetQuerry = Nothing
@@ -236,7 +236,7 @@ Partial Class M_AdvInterco_Elimination_Asso
         Me.cboInvestingCo.assemblyName = "ObreRix"
         Me.cboInvestingCo.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestingCo.ConnectionString = Nothing
-        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestingCo.DecimalPoint = 0
         Me.cboInvestingCo.IncludeField = Nothing
         Me.cboInvestingCo.IncludeID = False
@@ -245,7 +245,7 @@ Partial Class M_AdvInterco_Elimination_Asso
         Me.cboInvestingCo.MaxLength = Nothing
         Me.cboInvestingCo.Name = "cboInvestingCo"
         Me.cboInvestingCo.OrderBy = Nothing
-        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Type1
+        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCo.ReturnValue = Nothing
         Me.cboInvestingCo.RowsPerPage = 0
         Me.cboInvestingCo.SetQuerry = Nothing
@@ -305,7 +305,7 @@ Partial Class M_AdvInterco_Elimination_Asso
         '
         'txtIntercoDesc
         '
-        Me.txtIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtIntercoDesc.Location = New System.Drawing.Point(135, 53)
         Me.txtIntercoDesc.MaxLength = 95
         Me.txtIntercoDesc.Name = "txtIntercoDesc"
@@ -351,7 +351,7 @@ Partial Class M_AdvInterco_Elimination_Asso
         '
         'txtUPRemarks
         '
-        Me.txtUPRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtUPRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtUPRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtUPRemarks.Location = New System.Drawing.Point(125, 110)
         Me.txtUPRemarks.Multiline = True
@@ -374,7 +374,7 @@ Partial Class M_AdvInterco_Elimination_Asso
         'txtUPIntercoDesc
         '
         Me.txtUPIntercoDesc.BackColor = System.Drawing.Color.White
-        Me.txtUPIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtUPIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtUPIntercoDesc.Enabled = False
         Me.txtUPIntercoDesc.Location = New System.Drawing.Point(210, 32)
         Me.txtUPIntercoDesc.MaxLength = 100
@@ -442,7 +442,7 @@ Partial Class M_AdvInterco_Elimination_Asso
         'txtUnrealProfitAggregateCode
         '
         Me.txtUnrealProfitAggregateCode.BackColor = System.Drawing.Color.White
-        Me.txtUnrealProfitAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtUnrealProfitAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtUnrealProfitAggregateCode.Enabled = False
         Me.txtUnrealProfitAggregateCode.Location = New System.Drawing.Point(162, 32)
         Me.txtUnrealProfitAggregateCode.MaxLength = 100
@@ -914,7 +914,7 @@ Partial Class M_AdvInterco_Elimination_Asso
         Me.cboAllocateSegment.assemblyName = ""
         Me.cboAllocateSegment.BackColor = System.Drawing.Color.Transparent
         Me.cboAllocateSegment.ConnectionString = Nothing
-        Me.cboAllocateSegment.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboAllocateSegment.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAllocateSegment.DecimalPoint = 0
         Me.cboAllocateSegment.IncludeField = Nothing
         Me.cboAllocateSegment.IncludeID = False
@@ -923,7 +923,7 @@ Partial Class M_AdvInterco_Elimination_Asso
         Me.cboAllocateSegment.MaxLength = Nothing
         Me.cboAllocateSegment.Name = "cboAllocateSegment"
         Me.cboAllocateSegment.OrderBy = Nothing
-        Me.cboAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Type1
+        Me.cboAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAllocateSegment.ReturnValue = Nothing
         Me.cboAllocateSegment.RowsPerPage = 0
         Me.cboAllocateSegment.SetQuerry = Nothing
@@ -970,7 +970,7 @@ Partial Class M_AdvInterco_Elimination_Asso
         Me.cboTaxRateCategory.assemblyName = "ValsaNo"
         Me.cboTaxRateCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboTaxRateCategory.ConnectionString = Nothing
-        Me.cboTaxRateCategory.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboTaxRateCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTaxRateCategory.DecimalPoint = 0
         Me.cboTaxRateCategory.IncludeField = Nothing
         Me.cboTaxRateCategory.IncludeID = False
@@ -979,7 +979,7 @@ Partial Class M_AdvInterco_Elimination_Asso
         Me.cboTaxRateCategory.MaxLength = Nothing
         Me.cboTaxRateCategory.Name = "cboTaxRateCategory"
         Me.cboTaxRateCategory.OrderBy = Nothing
-        Me.cboTaxRateCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Type1
+        Me.cboTaxRateCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTaxRateCategory.ReturnValue = Nothing
         Me.cboTaxRateCategory.RowsPerPage = 0
         Me.cboTaxRateCategory.SetQuerry = Nothing

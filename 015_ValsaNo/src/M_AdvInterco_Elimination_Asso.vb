@@ -3,7 +3,7 @@ Imports DrateTix.FMerge_DataGridView_Ext
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class M_AdvInterco_Elimination_Asso
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer

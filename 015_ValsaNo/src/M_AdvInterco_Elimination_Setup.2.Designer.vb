@@ -1,5 +1,5 @@
 Partial Class M_AdvInterco_Elimination_Setup
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents lblDefineEntity As System.Windows.Forms.Label
     Friend WithEvents lblIntercoDesc As System.Windows.Forms.Label

@@ -5,7 +5,7 @@ Imports DrateTix.clsExtend
 Imports GlobalModule
 
 Partial Public Class M_AdvInterco_Elimination_Setup
-    Inherits FMergeBusiness.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Import Function"
     ''' <summary>

@@ -226,7 +226,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         Me.cboAggregate.assemblyName = "ObreRix"
         Me.cboAggregate.BackColor = System.Drawing.Color.Transparent
         Me.cboAggregate.ConnectionString = Nothing
-        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.chrDataType
+        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAggregate.DecimalPoint = 0
         Me.cboAggregate.IncludeField = Nothing
         Me.cboAggregate.IncludeID = False
@@ -235,7 +235,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         Me.cboAggregate.MaxLength = Nothing
         Me.cboAggregate.Name = "cboAggregate"
         Me.cboAggregate.OrderBy = Nothing
-        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELF
+        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAggregate.ReturnValue = Nothing
         Me.cboAggregate.RowsPerPage = 0
         Me.cboAggregate.SetQuerry = Nothing
@@ -257,7 +257,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         'txtRevenueAggregateCode
         '
         Me.txtRevenueAggregateCode.BackColor = System.Drawing.Color.White
-        Me.txtRevenueAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.chrDataType
+        Me.txtRevenueAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRevenueAggregateCode.Enabled = False
         Me.txtRevenueAggregateCode.Location = New System.Drawing.Point(162, 32)
         Me.txtRevenueAggregateCode.MaxLength = 100
@@ -277,7 +277,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         Me.cboInvestingCo.assemblyName = "ObreRix"
         Me.cboInvestingCo.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestingCo.ConnectionString = Nothing
-        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.chrDataType
+        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestingCo.DecimalPoint = 0
         Me.cboInvestingCo.IncludeField = Nothing
         Me.cboInvestingCo.IncludeID = False
@@ -286,7 +286,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         Me.cboInvestingCo.MaxLength = Nothing
         Me.cboInvestingCo.Name = "cboInvestingCo"
         Me.cboInvestingCo.OrderBy = Nothing
-        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELF
+        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCo.ReturnValue = Nothing
         Me.cboInvestingCo.RowsPerPage = 0
         Me.cboInvestingCo.SetQuerry = Nothing
@@ -346,7 +346,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         '
         'txtIntercoDesc
         '
-        Me.txtIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.chrDataType
+        Me.txtIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtIntercoDesc.Location = New System.Drawing.Point(135, 46)
         Me.txtIntercoDesc.MaxLength = 95
         Me.txtIntercoDesc.Name = "txtIntercoDesc"
@@ -403,7 +403,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         '
         'txtUPRemarks
         '
-        Me.txtUPRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.chrDataType
+        Me.txtUPRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtUPRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtUPRemarks.Location = New System.Drawing.Point(125, 250)
         Me.txtUPRemarks.Multiline = True
@@ -425,7 +425,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         '
         'txtRevRemarks
         '
-        Me.txtRevRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.chrDataType
+        Me.txtRevRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRevRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRevRemarks.Location = New System.Drawing.Point(125, 110)
         Me.txtRevRemarks.Multiline = True
@@ -448,7 +448,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         'txtUPIntercoDesc
         '
         Me.txtUPIntercoDesc.BackColor = System.Drawing.Color.White
-        Me.txtUPIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.chrDataType
+        Me.txtUPIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtUPIntercoDesc.Enabled = False
         Me.txtUPIntercoDesc.Location = New System.Drawing.Point(210, 173)
         Me.txtUPIntercoDesc.MaxLength = 100
@@ -462,7 +462,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         'txtRevenueIntercoDesc
         '
         Me.txtRevenueIntercoDesc.BackColor = System.Drawing.Color.White
-        Me.txtRevenueIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.chrDataType
+        Me.txtRevenueIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRevenueIntercoDesc.Enabled = False
         Me.txtRevenueIntercoDesc.Location = New System.Drawing.Point(210, 32)
         Me.txtRevenueIntercoDesc.MaxLength = 100
@@ -554,7 +554,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         'txtUnrealProfitAggregateCode
         '
         Me.txtUnrealProfitAggregateCode.BackColor = System.Drawing.Color.White
-        Me.txtUnrealProfitAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.chrDataType
+        Me.txtUnrealProfitAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtUnrealProfitAggregateCode.Enabled = False
         Me.txtUnrealProfitAggregateCode.Location = New System.Drawing.Point(162, 173)
         Me.txtUnrealProfitAggregateCode.MaxLength = 100
@@ -1011,7 +1011,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         Me.cboSegmentAllocateVariance.assemblyName = ""
         Me.cboSegmentAllocateVariance.BackColor = System.Drawing.Color.Transparent
         Me.cboSegmentAllocateVariance.ConnectionString = Nothing
-        Me.cboSegmentAllocateVariance.DataType = DrateTix.FMerge_LookUp.intDataType.chrDataType
+        Me.cboSegmentAllocateVariance.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSegmentAllocateVariance.DecimalPoint = 0
         Me.cboSegmentAllocateVariance.Enabled = False
         Me.cboSegmentAllocateVariance.IncludeField = Nothing
@@ -1021,7 +1021,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         Me.cboSegmentAllocateVariance.MaxLength = Nothing
         Me.cboSegmentAllocateVariance.Name = "cboSegmentAllocateVariance"
         Me.cboSegmentAllocateVariance.OrderBy = Nothing
-        Me.cboSegmentAllocateVariance.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELF
+        Me.cboSegmentAllocateVariance.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSegmentAllocateVariance.ReturnValue = Nothing
         Me.cboSegmentAllocateVariance.RowsPerPage = 0
         Me.cboSegmentAllocateVariance.SetQuerry = Nothing
@@ -1086,7 +1086,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         Me.cboAllocateSegment.assemblyName = ""
         Me.cboAllocateSegment.BackColor = System.Drawing.Color.Transparent
         Me.cboAllocateSegment.ConnectionString = Nothing
-        Me.cboAllocateSegment.DataType = DrateTix.FMerge_LookUp.intDataType.chrDataType
+        Me.cboAllocateSegment.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAllocateSegment.DecimalPoint = 0
         Me.cboAllocateSegment.IncludeField = Nothing
         Me.cboAllocateSegment.IncludeID = False
@@ -1095,7 +1095,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         Me.cboAllocateSegment.MaxLength = Nothing
         Me.cboAllocateSegment.Name = "cboAllocateSegment"
         Me.cboAllocateSegment.OrderBy = Nothing
-        Me.cboAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELF
+        Me.cboAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAllocateSegment.ReturnValue = Nothing
         Me.cboAllocateSegment.RowsPerPage = 0
         Me.cboAllocateSegment.SetQuerry = Nothing
@@ -1144,7 +1144,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         Me.cboTaxRateCategory.assemblyName = "ValsaNo"
         Me.cboTaxRateCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboTaxRateCategory.ConnectionString = Nothing
-        Me.cboTaxRateCategory.DataType = DrateTix.FMerge_LookUp.intDataType.chrDataType
+        Me.cboTaxRateCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTaxRateCategory.DecimalPoint = 0
         Me.cboTaxRateCategory.IncludeField = Nothing
         Me.cboTaxRateCategory.IncludeID = False
@@ -1153,7 +1153,7 @@ Partial Class M_AdvInterco_Elimination_Setup
         Me.cboTaxRateCategory.MaxLength = Nothing
         Me.cboTaxRateCategory.Name = "cboTaxRateCategory"
         Me.cboTaxRateCategory.OrderBy = Nothing
-        Me.cboTaxRateCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELF
+        Me.cboTaxRateCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTaxRateCategory.ReturnValue = Nothing
         Me.cboTaxRateCategory.RowsPerPage = 0
         Me.cboTaxRateCategory.SetQuerry = Nothing

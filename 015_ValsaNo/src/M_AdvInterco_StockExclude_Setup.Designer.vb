@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_AdvInterco_StockExclude_Setup
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -141,7 +141,7 @@ Partial Class M_AdvInterco_StockExclude_Setup
         '
         'txtIntercoDesc
         '
-        Me.txtIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.DefaultDataType
+        Me.txtIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtIntercoDesc.Location = New System.Drawing.Point(131, 82)
         Me.txtIntercoDesc.MaxLength = 100
         Me.txtIntercoDesc.Name = "txtIntercoDesc"
@@ -304,7 +304,7 @@ Partial Class M_AdvInterco_StockExclude_Setup
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.DefaultDataType
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(131, 56)
         Me.txtCode.MaxLength = 10
         Me.txtCode.Name = "txtCode"

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_Compare_Ver
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -81,7 +81,7 @@ Partial Class M_Compare_Ver
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.uppercase
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtCode.Location = New System.Drawing.Point(325, 75)
         Me.txtCode.MaxLength = 8
@@ -135,7 +135,7 @@ Partial Class M_Compare_Ver
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.uppercase
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(325, 103)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

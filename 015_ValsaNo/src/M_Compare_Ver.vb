@@ -6,7 +6,7 @@ Imports FMergeBusiness
 ''' </summary>
 ''' <remarks></remarks>
 Public Class M_Compare_Ver
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
 #Region " Windows Form Designer generated code "
     ''' <summary>

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_DCF_Category
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -319,7 +319,7 @@ Partial Class M_DCF_Category
         '
         'txtDesc
         '
-        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDesc.Location = New System.Drawing.Point(209, 76)
         Me.txtDesc.MaxLength = 100
         Me.txtDesc.Name = "txtDesc"
@@ -339,7 +339,7 @@ Partial Class M_DCF_Category
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(209, 51)
         Me.txtCode.MaxLength = 8
         Me.txtCode.Name = "txtCode"
@@ -355,7 +355,7 @@ Partial Class M_DCF_Category
         Me.cboDCFTranxDesc.assemblyName = "ObreRix"
         Me.cboDCFTranxDesc.BackColor = System.Drawing.Color.Transparent
         Me.cboDCFTranxDesc.ConnectionString = Nothing
-        Me.cboDCFTranxDesc.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboDCFTranxDesc.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDCFTranxDesc.DecimalPoint = 0
         Me.cboDCFTranxDesc.IncludeField = Nothing
         Me.cboDCFTranxDesc.IncludeID = False
@@ -364,7 +364,7 @@ Partial Class M_DCF_Category
         Me.cboDCFTranxDesc.MaxLength = Nothing
         Me.cboDCFTranxDesc.Name = "cboDCFTranxDesc"
         Me.cboDCFTranxDesc.OrderBy = Nothing
-        Me.cboDCFTranxDesc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLServerStoreProcedure
+        Me.cboDCFTranxDesc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboDCFTranxDesc.ReturnValue = Nothing
         Me.cboDCFTranxDesc.RowsPerPage = 0
         Me.cboDCFTranxDesc.SetQuerry = Nothing
@@ -381,7 +381,7 @@ Partial Class M_DCF_Category
         Me.cboHeader.assemblyName = "ObreRix"
         Me.cboHeader.BackColor = System.Drawing.Color.Transparent
         Me.cboHeader.ConnectionString = Nothing
-        Me.cboHeader.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboHeader.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboHeader.DecimalPoint = 0
         Me.cboHeader.Enabled = False
         Me.cboHeader.IncludeField = Nothing
@@ -391,7 +391,7 @@ Partial Class M_DCF_Category
         Me.cboHeader.MaxLength = Nothing
         Me.cboHeader.Name = "cboHeader"
         Me.cboHeader.OrderBy = Nothing
-        Me.cboHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLServerStoreProcedure
+        Me.cboHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboHeader.ReturnValue = Nothing
         Me.cboHeader.RowsPerPage = 0
         Me.cboHeader.SetQuerry = Nothing

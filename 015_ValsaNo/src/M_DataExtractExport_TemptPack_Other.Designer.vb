@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_DataExtractExport_TemptPack_Other
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -177,7 +177,7 @@ Partial Class M_DataExtractExport_TemptPack_Other
         '
         'txtDesc
         '
-        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDesc.Location = New System.Drawing.Point(209, 82)
         Me.txtDesc.MaxLength = 100
         Me.txtDesc.Name = "txtDesc"
@@ -197,7 +197,7 @@ Partial Class M_DataExtractExport_TemptPack_Other
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(209, 57)
         Me.txtCode.MaxLength = 8
         Me.txtCode.Name = "txtCode"

@@ -3,7 +3,7 @@ Option Explicit On
 Imports FMergeBusiness
 
 Partial Public Class M_DataExtractExport_TemptSetup
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
 #Region " Control Event "
  

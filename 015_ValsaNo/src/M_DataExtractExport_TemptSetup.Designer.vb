@@ -1,5 +1,5 @@
 Partial Class M_DataExtractExport_TemptSetup
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -208,7 +208,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboDataSource.assemblyName = ""
         Me.cboDataSource.BackColor = System.Drawing.Color.Transparent
         Me.cboDataSource.ConnectionString = Nothing
-        Me.cboDataSource.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Data
+        Me.cboDataSource.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDataSource.DecimalPoint = 0
         Me.cboDataSource.IncludeField = Nothing
         Me.cboDataSource.IncludeID = False
@@ -217,7 +217,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboDataSource.MaxLength = Nothing
         Me.cboDataSource.Name = "cboDataSource"
         Me.cboDataSource.OrderBy = Nothing
-        Me.cboDataSource.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboDataSource.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDataSource.ReturnValue = Nothing
         Me.cboDataSource.RowsPerPage = Nothing
         Me.cboDataSource.SetQuerry = Nothing
@@ -270,7 +270,7 @@ Partial Class M_DataExtractExport_TemptSetup
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.FMerge_Text
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCode.Location = New System.Drawing.Point(249, 53)
         Me.txtCode.MaxLength = 8
@@ -293,7 +293,7 @@ Partial Class M_DataExtractExport_TemptSetup
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.FMerge_Text
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDescription.Location = New System.Drawing.Point(249, 80)
         Me.txtDescription.MaxLength = 31
@@ -321,7 +321,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboPrimary.assemblyName = Nothing
         Me.cboPrimary.BackColor = System.Drawing.Color.Transparent
         Me.cboPrimary.ConnectionString = Nothing
-        Me.cboPrimary.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Data
+        Me.cboPrimary.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPrimary.DecimalPoint = 0
         Me.cboPrimary.IncludeField = Nothing
         Me.cboPrimary.IncludeID = False
@@ -330,7 +330,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboPrimary.MaxLength = Nothing
         Me.cboPrimary.Name = "cboPrimary"
         Me.cboPrimary.OrderBy = Nothing
-        Me.cboPrimary.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboPrimary.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPrimary.ReturnValue = Nothing
         Me.cboPrimary.RowsPerPage = Nothing
         Me.cboPrimary.SetQuerry = Nothing
@@ -367,7 +367,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboDataFormat.assemblyName = ""
         Me.cboDataFormat.BackColor = System.Drawing.Color.Transparent
         Me.cboDataFormat.ConnectionString = Nothing
-        Me.cboDataFormat.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Data
+        Me.cboDataFormat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDataFormat.DecimalPoint = 0
         Me.cboDataFormat.IncludeField = Nothing
         Me.cboDataFormat.IncludeID = False
@@ -376,7 +376,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboDataFormat.MaxLength = Nothing
         Me.cboDataFormat.Name = "cboDataFormat"
         Me.cboDataFormat.OrderBy = Nothing
-        Me.cboDataFormat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboDataFormat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDataFormat.ReturnValue = Nothing
         Me.cboDataFormat.RowsPerPage = Nothing
         Me.cboDataFormat.SetQuerry = Nothing
@@ -426,7 +426,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboSecondary.assemblyName = Nothing
         Me.cboSecondary.BackColor = System.Drawing.Color.Transparent
         Me.cboSecondary.ConnectionString = Nothing
-        Me.cboSecondary.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Data
+        Me.cboSecondary.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSecondary.DecimalPoint = 0
         Me.cboSecondary.IncludeField = Nothing
         Me.cboSecondary.IncludeID = False
@@ -435,7 +435,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboSecondary.MaxLength = Nothing
         Me.cboSecondary.Name = "cboSecondary"
         Me.cboSecondary.OrderBy = Nothing
-        Me.cboSecondary.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboSecondary.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSecondary.ReturnValue = Nothing
         Me.cboSecondary.RowsPerPage = Nothing
         Me.cboSecondary.SetQuerry = Nothing
@@ -456,8 +456,8 @@ Partial Class M_DataExtractExport_TemptSetup
         '
         'txtNumber
         '
-        Me.txtNumber.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtNumber.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtNumber.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtNumber.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtNumber.DecimalPoint = 0
         Me.txtNumber.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtNumber.Location = New System.Drawing.Point(249, 215)
@@ -485,7 +485,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboSegmentType.assemblyName = Nothing
         Me.cboSegmentType.BackColor = System.Drawing.Color.Transparent
         Me.cboSegmentType.ConnectionString = Nothing
-        Me.cboSegmentType.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Data
+        Me.cboSegmentType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSegmentType.DecimalPoint = 0
         Me.cboSegmentType.IncludeField = Nothing
         Me.cboSegmentType.IncludeID = False
@@ -494,7 +494,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboSegmentType.MaxLength = Nothing
         Me.cboSegmentType.Name = "cboSegmentType"
         Me.cboSegmentType.OrderBy = Nothing
-        Me.cboSegmentType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboSegmentType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSegmentType.ReturnValue = Nothing
         Me.cboSegmentType.RowsPerPage = Nothing
         Me.cboSegmentType.SetQuerry = Nothing
@@ -521,7 +521,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboSegmentListing.assemblyName = Nothing
         Me.cboSegmentListing.BackColor = System.Drawing.Color.Transparent
         Me.cboSegmentListing.ConnectionString = Nothing
-        Me.cboSegmentListing.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Data
+        Me.cboSegmentListing.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSegmentListing.DecimalPoint = 0
         Me.cboSegmentListing.IncludeField = Nothing
         Me.cboSegmentListing.IncludeID = False
@@ -530,7 +530,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboSegmentListing.MaxLength = Nothing
         Me.cboSegmentListing.Name = "cboSegmentListing"
         Me.cboSegmentListing.OrderBy = Nothing
-        Me.cboSegmentListing.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboSegmentListing.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSegmentListing.ReturnValue = Nothing
         Me.cboSegmentListing.RowsPerPage = Nothing
         Me.cboSegmentListing.SetQuerry = Nothing
@@ -581,7 +581,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboSegment.assemblyName = Nothing
         Me.cboSegment.BackColor = System.Drawing.Color.Transparent
         Me.cboSegment.ConnectionString = Nothing
-        Me.cboSegment.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Data
+        Me.cboSegment.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSegment.DecimalPoint = 0
         Me.cboSegment.IncludeField = Nothing
         Me.cboSegment.IncludeID = False
@@ -590,7 +590,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboSegment.MaxLength = Nothing
         Me.cboSegment.Name = "cboSegment"
         Me.cboSegment.OrderBy = Nothing
-        Me.cboSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSegment.ReturnValue = Nothing
         Me.cboSegment.RowsPerPage = Nothing
         Me.cboSegment.SetQuerry = Nothing
@@ -617,7 +617,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboBudgetPlan.assemblyName = Nothing
         Me.cboBudgetPlan.BackColor = System.Drawing.Color.Transparent
         Me.cboBudgetPlan.ConnectionString = Nothing
-        Me.cboBudgetPlan.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Data
+        Me.cboBudgetPlan.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBudgetPlan.DecimalPoint = 0
         Me.cboBudgetPlan.IncludeField = Nothing
         Me.cboBudgetPlan.IncludeID = False
@@ -626,7 +626,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboBudgetPlan.MaxLength = Nothing
         Me.cboBudgetPlan.Name = "cboBudgetPlan"
         Me.cboBudgetPlan.OrderBy = Nothing
-        Me.cboBudgetPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboBudgetPlan.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBudgetPlan.ReturnValue = Nothing
         Me.cboBudgetPlan.RowsPerPage = Nothing
         Me.cboBudgetPlan.SetQuerry = Nothing
@@ -748,7 +748,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboBudgetJrActual2.assemblyName = Nothing
         Me.cboBudgetJrActual2.BackColor = System.Drawing.Color.Transparent
         Me.cboBudgetJrActual2.ConnectionString = Nothing
-        Me.cboBudgetJrActual2.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Data
+        Me.cboBudgetJrActual2.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBudgetJrActual2.DecimalPoint = 0
         Me.cboBudgetJrActual2.IncludeField = Nothing
         Me.cboBudgetJrActual2.IncludeID = False
@@ -757,7 +757,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboBudgetJrActual2.MaxLength = Nothing
         Me.cboBudgetJrActual2.Name = "cboBudgetJrActual2"
         Me.cboBudgetJrActual2.OrderBy = Nothing
-        Me.cboBudgetJrActual2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboBudgetJrActual2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBudgetJrActual2.ReturnValue = Nothing
         Me.cboBudgetJrActual2.RowsPerPage = Nothing
         Me.cboBudgetJrActual2.SetQuerry = Nothing
@@ -784,7 +784,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboBudgetJrActual1.assemblyName = Nothing
         Me.cboBudgetJrActual1.BackColor = System.Drawing.Color.Transparent
         Me.cboBudgetJrActual1.ConnectionString = Nothing
-        Me.cboBudgetJrActual1.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Data
+        Me.cboBudgetJrActual1.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBudgetJrActual1.DecimalPoint = 0
         Me.cboBudgetJrActual1.IncludeField = Nothing
         Me.cboBudgetJrActual1.IncludeID = False
@@ -793,7 +793,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboBudgetJrActual1.MaxLength = Nothing
         Me.cboBudgetJrActual1.Name = "cboBudgetJrActual1"
         Me.cboBudgetJrActual1.OrderBy = Nothing
-        Me.cboBudgetJrActual1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboBudgetJrActual1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBudgetJrActual1.ReturnValue = Nothing
         Me.cboBudgetJrActual1.RowsPerPage = Nothing
         Me.cboBudgetJrActual1.SetQuerry = Nothing
@@ -1016,7 +1016,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboCFMethod.assemblyName = Nothing
         Me.cboCFMethod.BackColor = System.Drawing.Color.Transparent
         Me.cboCFMethod.ConnectionString = Nothing
-        Me.cboCFMethod.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_Data
+        Me.cboCFMethod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFMethod.DecimalPoint = 0
         Me.cboCFMethod.IncludeField = Nothing
         Me.cboCFMethod.IncludeID = False
@@ -1025,7 +1025,7 @@ Partial Class M_DataExtractExport_TemptSetup
         Me.cboCFMethod.MaxLength = Nothing
         Me.cboCFMethod.Name = "cboCFMethod"
         Me.cboCFMethod.OrderBy = Nothing
-        Me.cboCFMethod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboCFMethod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFMethod.ReturnValue = Nothing
         Me.cboCFMethod.RowsPerPage = Nothing
         Me.cboCFMethod.SetQuerry = Nothing

@@ -6,7 +6,7 @@ Imports ValsaNo.LangRes.Forms.Forms_DataExtractExport_TemptSetup
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class M_DataExtractExport_TemptSetup
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer

@@ -1,5 +1,5 @@
 Partial Class M_InterCoDiv_Main
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -26,8 +26,8 @@ Partial Class M_InterCoDiv_Main
         Me.chkInvCoCurRate.TabIndex = 32
         Me.chkInvCoCurRate.Text = "Edit"
         Me.chkInvCoCurRate.UseVisualStyleBackColor = False
-        Me.txtInvCoCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ActivateNegative
-        Me.txtInvCoCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.IsDecimal
+        Me.txtInvCoCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtInvCoCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtInvCoCurRate.DecimalPoint = 13
         Me.txtInvCoCurRate.Enabled = False
         Me.txtInvCoCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -38,8 +38,8 @@ Partial Class M_InterCoDiv_Main
         Me.txtInvCoCurRate.TabIndex = 31
         Me.txtInvCoCurRate.Text = "0"
         Me.txtInvCoCurRate.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.txtAmtOwningBy.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ActivateNegative
-        Me.txtAmtOwningBy.DataType = DrateTix.FMerge_NumberBox.intDataType.IsNumeric
+        Me.txtAmtOwningBy.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtAmtOwningBy.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAmtOwningBy.DecimalPoint = 0
         Me.txtAmtOwningBy.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAmtOwningBy.Location = New System.Drawing.Point(475, 192)
@@ -88,7 +88,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboDivPayRecInvCo.assemblyName = "ObreRix"
         Me.cboDivPayRecInvCo.BackColor = System.Drawing.Color.Transparent
         Me.cboDivPayRecInvCo.ConnectionString = Nothing
-        Me.cboDivPayRecInvCo.DataType = DrateTix.FMerge_LookUp.intDataType.IsAlphaNumeric
+        Me.cboDivPayRecInvCo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDivPayRecInvCo.DecimalPoint = 0
         Me.cboDivPayRecInvCo.Enabled = False
         Me.cboDivPayRecInvCo.IncludeField = Nothing
@@ -98,7 +98,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboDivPayRecInvCo.MaxLength = Nothing
         Me.cboDivPayRecInvCo.Name = "cboDivPayRecInvCo"
         Me.cboDivPayRecInvCo.OrderBy = Nothing
-        Me.cboDivPayRecInvCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NormapPurpose
+        Me.cboDivPayRecInvCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDivPayRecInvCo.ReturnValue = Nothing
         Me.cboDivPayRecInvCo.RowsPerPage = 0
         Me.cboDivPayRecInvCo.SetQuerry = Nothing
@@ -106,7 +106,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboDivPayRecInvCo.StarRankingField = Nothing
         Me.cboDivPayRecInvCo.TabIndex = 27
         Me.cboDivPayRecInvCo.WhereClause = Nothing
-        Me.txtInvCoCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.IsAlphaNumeric
+        Me.txtInvCoCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtInvCoCurCode.Enabled = False
         Me.txtInvCoCurCode.Location = New System.Drawing.Point(703, 220)
         Me.txtInvCoCurCode.Name = "txtInvCoCurCode"
@@ -115,7 +115,7 @@ Partial Class M_InterCoDiv_Main
         Me.txtInvCoCurCode.TabIndex = 36
         Me.txtInvCoCurCode.TabStop = False
         Me.txtInvCoCurCode.Visible = False
-        Me.txtInvCoCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.IsAlphaNumeric
+        Me.txtInvCoCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtInvCoCurDesc.Enabled = False
         Me.txtInvCoCurDesc.Location = New System.Drawing.Point(147, 193)
         Me.txtInvCoCurDesc.Name = "txtInvCoCurDesc"
@@ -157,7 +157,7 @@ Partial Class M_InterCoDiv_Main
         Me.lblDivPayAcc.Size = New System.Drawing.Size(108, 15)
         Me.lblDivPayAcc.TabIndex = 3
         Me.lblDivPayAcc.Text = "Div Payable Acc"
-        Me.txtNCICurCode.DataType = DrateTix.FMerge_TextBox.intDataType.IsAlphaNumeric
+        Me.txtNCICurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtNCICurCode.Enabled = False
         Me.txtNCICurCode.Location = New System.Drawing.Point(642, 220)
         Me.txtNCICurCode.Name = "txtNCICurCode"
@@ -174,8 +174,8 @@ Partial Class M_InterCoDiv_Main
         Me.chkOtherPayable.TabIndex = 19
         Me.chkOtherPayable.Text = "Edit"
         Me.chkOtherPayable.UseVisualStyleBackColor = False
-        Me.txtNCICurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ActivateNegative
-        Me.txtNCICurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.IsDecimal
+        Me.txtNCICurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtNCICurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtNCICurRate.DecimalPoint = 13
         Me.txtNCICurRate.Enabled = False
         Me.txtNCICurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -187,7 +187,7 @@ Partial Class M_InterCoDiv_Main
         Me.txtNCICurRate.TabStop = False
         Me.txtNCICurRate.Text = "0"
         Me.txtNCICurRate.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.txtNCICurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.IsAlphaNumeric
+        Me.txtNCICurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtNCICurDesc.Enabled = False
         Me.txtNCICurDesc.Location = New System.Drawing.Point(147, 120)
         Me.txtNCICurDesc.Name = "txtNCICurDesc"
@@ -208,7 +208,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboAccOtherPayable.assemblyName = "ObreRix"
         Me.cboAccOtherPayable.BackColor = System.Drawing.Color.Transparent
         Me.cboAccOtherPayable.ConnectionString = Nothing
-        Me.cboAccOtherPayable.DataType = DrateTix.FMerge_LookUp.intDataType.IsAlphaNumeric
+        Me.cboAccOtherPayable.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAccOtherPayable.DecimalPoint = 0
         Me.cboAccOtherPayable.IncludeField = Nothing
         Me.cboAccOtherPayable.IncludeID = False
@@ -217,7 +217,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboAccOtherPayable.MaxLength = Nothing
         Me.cboAccOtherPayable.Name = "cboAccOtherPayable"
         Me.cboAccOtherPayable.OrderBy = Nothing
-        Me.cboAccOtherPayable.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NormapPurpose
+        Me.cboAccOtherPayable.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAccOtherPayable.ReturnValue = Nothing
         Me.cboAccOtherPayable.RowsPerPage = 0
         Me.cboAccOtherPayable.SetQuerry = Nothing
@@ -225,8 +225,8 @@ Partial Class M_InterCoDiv_Main
         Me.cboAccOtherPayable.StarRankingField = Nothing
         Me.cboAccOtherPayable.TabIndex = 17
         Me.cboAccOtherPayable.WhereClause = Nothing
-        Me.txtTotalOtherPayable.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ActivateNegative
-        Me.txtTotalOtherPayable.DataType = DrateTix.FMerge_NumberBox.intDataType.IsNumeric
+        Me.txtTotalOtherPayable.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTotalOtherPayable.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalOtherPayable.DecimalPoint = 0
         Me.txtTotalOtherPayable.Enabled = False
         Me.txtTotalOtherPayable.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -246,8 +246,8 @@ Partial Class M_InterCoDiv_Main
         Me.chkAmtOwing.TabIndex = 12
         Me.chkAmtOwing.Text = "Edit"
         Me.chkAmtOwing.UseVisualStyleBackColor = False
-        Me.txtInvEntCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ActivateNegative
-        Me.txtInvEntCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.IsDecimal
+        Me.txtInvEntCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtInvEntCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtInvEntCurRate.DecimalPoint = 13
         Me.txtInvEntCurRate.Enabled = False
         Me.txtInvEntCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -259,7 +259,7 @@ Partial Class M_InterCoDiv_Main
         Me.txtInvEntCurRate.TabStop = False
         Me.txtInvEntCurRate.Text = "0"
         Me.txtInvEntCurRate.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.txtInvEntCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.IsAlphaNumeric
+        Me.txtInvEntCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtInvEntCurCode.Enabled = False
         Me.txtInvEntCurCode.Location = New System.Drawing.Point(583, 220)
         Me.txtInvEntCurCode.Name = "txtInvEntCurCode"
@@ -268,7 +268,7 @@ Partial Class M_InterCoDiv_Main
         Me.txtInvEntCurCode.TabIndex = 34
         Me.txtInvEntCurCode.TabStop = False
         Me.txtInvEntCurCode.Visible = False
-        Me.txtInvEntCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.IsAlphaNumeric
+        Me.txtInvEntCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtInvEntCurDesc.Enabled = False
         Me.txtInvEntCurDesc.Location = New System.Drawing.Point(147, 95)
         Me.txtInvEntCurDesc.Name = "txtInvEntCurDesc"
@@ -318,7 +318,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboAccAmtOwing.assemblyName = "ObreRix"
         Me.cboAccAmtOwing.BackColor = System.Drawing.Color.Transparent
         Me.cboAccAmtOwing.ConnectionString = Nothing
-        Me.cboAccAmtOwing.DataType = DrateTix.FMerge_LookUp.intDataType.IsAlphaNumeric
+        Me.cboAccAmtOwing.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAccAmtOwing.DecimalPoint = 0
         Me.cboAccAmtOwing.IncludeField = Nothing
         Me.cboAccAmtOwing.IncludeID = False
@@ -327,7 +327,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboAccAmtOwing.MaxLength = Nothing
         Me.cboAccAmtOwing.Name = "cboAccAmtOwing"
         Me.cboAccAmtOwing.OrderBy = Nothing
-        Me.cboAccAmtOwing.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NormapPurpose
+        Me.cboAccAmtOwing.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAccAmtOwing.ReturnValue = Nothing
         Me.cboAccAmtOwing.RowsPerPage = 0
         Me.cboAccAmtOwing.SetQuerry = Nothing
@@ -335,8 +335,8 @@ Partial Class M_InterCoDiv_Main
         Me.cboAccAmtOwing.StarRankingField = Nothing
         Me.cboAccAmtOwing.TabIndex = 10
         Me.cboAccAmtOwing.WhereClause = Nothing
-        Me.txtTotalAmtOwing.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ActivateNegative
-        Me.txtTotalAmtOwing.DataType = DrateTix.FMerge_NumberBox.intDataType.IsNumeric
+        Me.txtTotalAmtOwing.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTotalAmtOwing.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalAmtOwing.DecimalPoint = 0
         Me.txtTotalAmtOwing.Enabled = False
         Me.txtTotalAmtOwing.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -354,7 +354,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboAccAmtOwingBy.assemblyName = "ObreRix"
         Me.cboAccAmtOwingBy.BackColor = System.Drawing.Color.Transparent
         Me.cboAccAmtOwingBy.ConnectionString = Nothing
-        Me.cboAccAmtOwingBy.DataType = DrateTix.FMerge_LookUp.intDataType.IsAlphaNumeric
+        Me.cboAccAmtOwingBy.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAccAmtOwingBy.DecimalPoint = 0
         Me.cboAccAmtOwingBy.IncludeField = Nothing
         Me.cboAccAmtOwingBy.IncludeID = False
@@ -363,7 +363,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboAccAmtOwingBy.MaxLength = Nothing
         Me.cboAccAmtOwingBy.Name = "cboAccAmtOwingBy"
         Me.cboAccAmtOwingBy.OrderBy = Nothing
-        Me.cboAccAmtOwingBy.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NormapPurpose
+        Me.cboAccAmtOwingBy.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAccAmtOwingBy.ReturnValue = Nothing
         Me.cboAccAmtOwingBy.RowsPerPage = 0
         Me.cboAccAmtOwingBy.SetQuerry = Nothing
@@ -397,7 +397,7 @@ Partial Class M_InterCoDiv_Main
         Me.bpnlJournalEntry.Name = "bpnlJournalEntry"
         Me.bpnlJournalEntry.Size = New System.Drawing.Size(891, 253)
         Me.bpnlJournalEntry.TabIndex = 0
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.IsAlphaNumeric
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemarks.Location = New System.Drawing.Point(77, 205)
         Me.txtRemarks.MaxLength = 500
@@ -423,8 +423,8 @@ Partial Class M_InterCoDiv_Main
         Me.lblNote.TabIndex = 4
         Me.lblNote.Text = "Note: For display purpose only, please use" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Interco Div Elimination Journal Bat" & _
         "ch process" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "to generate journal entry"
-        Me.txtVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ActivateNegative
-        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.IsNumeric
+        Me.txtVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtVariance.DecimalPoint = 0
         Me.txtVariance.Enabled = False
         Me.txtVariance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -434,8 +434,8 @@ Partial Class M_InterCoDiv_Main
         Me.txtVariance.TabIndex = 9
         Me.txtVariance.Text = "0"
         Me.txtVariance.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.txtTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ActivateNegative
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.IsNumeric
+        Me.txtTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalCredit.DecimalPoint = 0
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -445,8 +445,8 @@ Partial Class M_InterCoDiv_Main
         Me.txtTotalCredit.TabIndex = 7
         Me.txtTotalCredit.Text = "0"
         Me.txtTotalCredit.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.txtTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.ActivateNegative
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.IsNumeric
+        Me.txtTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalDebit.DecimalPoint = 0
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

@@ -1,5 +1,5 @@
 Partial Class M_InterCoDiv_Main
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -125,7 +125,7 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivPayNCICurDesc
         '
-        Me.txtCFExtraDivPayNCICurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.strData
+        Me.txtCFExtraDivPayNCICurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCFExtraDivPayNCICurDesc.Enabled = False
         Me.txtCFExtraDivPayNCICurDesc.Location = New System.Drawing.Point(821, 99)
         Me.txtCFExtraDivPayNCICurDesc.Name = "txtCFExtraDivPayNCICurDesc"
@@ -137,7 +137,7 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivPayNCICurCode
         '
-        Me.txtCFExtraDivPayNCICurCode.DataType = DrateTix.FMerge_TextBox.intDataType.strData
+        Me.txtCFExtraDivPayNCICurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCFExtraDivPayNCICurCode.Enabled = False
         Me.txtCFExtraDivPayNCICurCode.Location = New System.Drawing.Point(821, 75)
         Me.txtCFExtraDivPayNCICurCode.Name = "txtCFExtraDivPayNCICurCode"
@@ -149,7 +149,7 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivPayInvEntCurDesc
         '
-        Me.txtCFExtraDivPayInvEntCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.strData
+        Me.txtCFExtraDivPayInvEntCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCFExtraDivPayInvEntCurDesc.Enabled = False
         Me.txtCFExtraDivPayInvEntCurDesc.Location = New System.Drawing.Point(821, 51)
         Me.txtCFExtraDivPayInvEntCurDesc.Name = "txtCFExtraDivPayInvEntCurDesc"
@@ -161,7 +161,7 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivPayInvEntCurCode
         '
-        Me.txtCFExtraDivPayInvEntCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.strData
+        Me.txtCFExtraDivPayInvEntCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCFExtraDivPayInvEntCurCode.Enabled = False
         Me.txtCFExtraDivPayInvEntCurCode.Location = New System.Drawing.Point(821, 27)
         Me.txtCFExtraDivPayInvEntCurCode.Name = "txtCFExtraDivPayInvEntCurCode"
@@ -179,7 +179,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayAccTwo.assemblyName = "ObreRix"
         Me.cboCFExtraDivPayAccTwo.BackColor = System.Drawing.Color.Transparent
         Me.cboCFExtraDivPayAccTwo.ConnectionString = Nothing
-        Me.cboCFExtraDivPayAccTwo.DataType = DrateTix.FMerge_LookUp.intDataType.strData
+        Me.cboCFExtraDivPayAccTwo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFExtraDivPayAccTwo.DecimalPoint = 0
         Me.cboCFExtraDivPayAccTwo.Enabled = False
         Me.cboCFExtraDivPayAccTwo.IncludeField = Nothing
@@ -189,7 +189,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayAccTwo.MaxLength = Nothing
         Me.cboCFExtraDivPayAccTwo.Name = "cboCFExtraDivPayAccTwo"
         Me.cboCFExtraDivPayAccTwo.OrderBy = Nothing
-        Me.cboCFExtraDivPayAccTwo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Database
+        Me.cboCFExtraDivPayAccTwo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFExtraDivPayAccTwo.ReturnValue = Nothing
         Me.cboCFExtraDivPayAccTwo.RowsPerPage = 0
         Me.cboCFExtraDivPayAccTwo.SetQuerry = Nothing
@@ -207,7 +207,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayAccOne.assemblyName = "ObreRix"
         Me.cboCFExtraDivPayAccOne.BackColor = System.Drawing.Color.Transparent
         Me.cboCFExtraDivPayAccOne.ConnectionString = Nothing
-        Me.cboCFExtraDivPayAccOne.DataType = DrateTix.FMerge_LookUp.intDataType.strData
+        Me.cboCFExtraDivPayAccOne.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFExtraDivPayAccOne.DecimalPoint = 0
         Me.cboCFExtraDivPayAccOne.Enabled = False
         Me.cboCFExtraDivPayAccOne.IncludeField = Nothing
@@ -217,7 +217,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayAccOne.MaxLength = Nothing
         Me.cboCFExtraDivPayAccOne.Name = "cboCFExtraDivPayAccOne"
         Me.cboCFExtraDivPayAccOne.OrderBy = Nothing
-        Me.cboCFExtraDivPayAccOne.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Database
+        Me.cboCFExtraDivPayAccOne.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFExtraDivPayAccOne.ReturnValue = Nothing
         Me.cboCFExtraDivPayAccOne.RowsPerPage = 0
         Me.cboCFExtraDivPayAccOne.SetQuerry = Nothing
@@ -245,7 +245,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboPayingParty.assemblyName = "ObreRix"
         Me.cboPayingParty.BackColor = System.Drawing.Color.Transparent
         Me.cboPayingParty.ConnectionString = Nothing
-        Me.cboPayingParty.DataType = DrateTix.FMerge_LookUp.intDataType.strData
+        Me.cboPayingParty.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPayingParty.DecimalPoint = 0
         Me.cboPayingParty.Enabled = False
         Me.cboPayingParty.IncludeField = Nothing
@@ -255,7 +255,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboPayingParty.MaxLength = Nothing
         Me.cboPayingParty.Name = "cboPayingParty"
         Me.cboPayingParty.OrderBy = Nothing
-        Me.cboPayingParty.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Database
+        Me.cboPayingParty.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPayingParty.ReturnValue = Nothing
         Me.cboPayingParty.RowsPerPage = 0
         Me.cboPayingParty.SetQuerry = Nothing
@@ -277,8 +277,8 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivPayNCILocalAmt
         '
-        Me.txtCFExtraDivPayNCILocalAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtCFExtraDivPayNCILocalAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.decData
+        Me.txtCFExtraDivPayNCILocalAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFExtraDivPayNCILocalAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFExtraDivPayNCILocalAmt.DecimalPoint = 13
         Me.txtCFExtraDivPayNCILocalAmt.Enabled = False
         Me.txtCFExtraDivPayNCILocalAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -293,8 +293,8 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivPayNCIAmt
         '
-        Me.txtCFExtraDivPayNCIAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtCFExtraDivPayNCIAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.decData
+        Me.txtCFExtraDivPayNCIAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFExtraDivPayNCIAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFExtraDivPayNCIAmt.DecimalPoint = 13
         Me.txtCFExtraDivPayNCIAmt.Enabled = False
         Me.txtCFExtraDivPayNCIAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -309,8 +309,8 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivPayNCIExRate
         '
-        Me.txtCFExtraDivPayNCIExRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtCFExtraDivPayNCIExRate.DataType = DrateTix.FMerge_NumberBox.intDataType.decData
+        Me.txtCFExtraDivPayNCIExRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFExtraDivPayNCIExRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFExtraDivPayNCIExRate.DecimalPoint = 13
         Me.txtCFExtraDivPayNCIExRate.Enabled = False
         Me.txtCFExtraDivPayNCIExRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -330,7 +330,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayNCISubCat.assemblyName = "ObreRix"
         Me.cboCFExtraDivPayNCISubCat.BackColor = System.Drawing.Color.Transparent
         Me.cboCFExtraDivPayNCISubCat.ConnectionString = Nothing
-        Me.cboCFExtraDivPayNCISubCat.DataType = DrateTix.FMerge_LookUp.intDataType.strData
+        Me.cboCFExtraDivPayNCISubCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFExtraDivPayNCISubCat.DecimalPoint = 0
         Me.cboCFExtraDivPayNCISubCat.Enabled = False
         Me.cboCFExtraDivPayNCISubCat.IncludeField = Nothing
@@ -340,7 +340,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayNCISubCat.MaxLength = Nothing
         Me.cboCFExtraDivPayNCISubCat.Name = "cboCFExtraDivPayNCISubCat"
         Me.cboCFExtraDivPayNCISubCat.OrderBy = Nothing
-        Me.cboCFExtraDivPayNCISubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Database
+        Me.cboCFExtraDivPayNCISubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFExtraDivPayNCISubCat.ReturnValue = Nothing
         Me.cboCFExtraDivPayNCISubCat.RowsPerPage = 0
         Me.cboCFExtraDivPayNCISubCat.SetQuerry = Nothing
@@ -358,7 +358,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayIntEntSubCat.assemblyName = "ObreRix"
         Me.cboCFExtraDivPayIntEntSubCat.BackColor = System.Drawing.Color.Transparent
         Me.cboCFExtraDivPayIntEntSubCat.ConnectionString = Nothing
-        Me.cboCFExtraDivPayIntEntSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.strData
+        Me.cboCFExtraDivPayIntEntSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFExtraDivPayIntEntSubCat.DecimalPoint = 0
         Me.cboCFExtraDivPayIntEntSubCat.Enabled = False
         Me.cboCFExtraDivPayIntEntSubCat.IncludeField = Nothing
@@ -368,7 +368,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayIntEntSubCat.MaxLength = Nothing
         Me.cboCFExtraDivPayIntEntSubCat.Name = "cboCFExtraDivPayIntEntSubCat"
         Me.cboCFExtraDivPayIntEntSubCat.OrderBy = Nothing
-        Me.cboCFExtraDivPayIntEntSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Database
+        Me.cboCFExtraDivPayIntEntSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFExtraDivPayIntEntSubCat.ReturnValue = Nothing
         Me.cboCFExtraDivPayIntEntSubCat.RowsPerPage = 0
         Me.cboCFExtraDivPayIntEntSubCat.SetQuerry = Nothing
@@ -390,8 +390,8 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivPayInvEntLocalAmt
         '
-        Me.txtCFExtraDivPayInvEntLocalAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtCFExtraDivPayInvEntLocalAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.decData
+        Me.txtCFExtraDivPayInvEntLocalAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFExtraDivPayInvEntLocalAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFExtraDivPayInvEntLocalAmt.DecimalPoint = 13
         Me.txtCFExtraDivPayInvEntLocalAmt.Enabled = False
         Me.txtCFExtraDivPayInvEntLocalAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -406,8 +406,8 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivPayInvEntAmt
         '
-        Me.txtCFExtraDivPayInvEntAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtCFExtraDivPayInvEntAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.decData
+        Me.txtCFExtraDivPayInvEntAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFExtraDivPayInvEntAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFExtraDivPayInvEntAmt.DecimalPoint = 13
         Me.txtCFExtraDivPayInvEntAmt.Enabled = False
         Me.txtCFExtraDivPayInvEntAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -422,8 +422,8 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivPayInvEntExRate
         '
-        Me.txtCFExtraDivPayInvEntExRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtCFExtraDivPayInvEntExRate.DataType = DrateTix.FMerge_NumberBox.intDataType.decData
+        Me.txtCFExtraDivPayInvEntExRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFExtraDivPayInvEntExRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFExtraDivPayInvEntExRate.DecimalPoint = 13
         Me.txtCFExtraDivPayInvEntExRate.Enabled = False
         Me.txtCFExtraDivPayInvEntExRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -473,7 +473,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayNCIHeader.assemblyName = Nothing
         Me.cboCFExtraDivPayNCIHeader.BackColor = System.Drawing.Color.Transparent
         Me.cboCFExtraDivPayNCIHeader.ConnectionString = Nothing
-        Me.cboCFExtraDivPayNCIHeader.DataType = DrateTix.FMerge_LookUp.intDataType.strData
+        Me.cboCFExtraDivPayNCIHeader.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFExtraDivPayNCIHeader.DecimalPoint = 0
         Me.cboCFExtraDivPayNCIHeader.IncludeField = Nothing
         Me.cboCFExtraDivPayNCIHeader.IncludeID = False
@@ -482,7 +482,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayNCIHeader.MaxLength = Nothing
         Me.cboCFExtraDivPayNCIHeader.Name = "cboCFExtraDivPayNCIHeader"
         Me.cboCFExtraDivPayNCIHeader.OrderBy = Nothing
-        Me.cboCFExtraDivPayNCIHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Database
+        Me.cboCFExtraDivPayNCIHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFExtraDivPayNCIHeader.ReturnValue = Nothing
         Me.cboCFExtraDivPayNCIHeader.RowsPerPage = 0
         Me.cboCFExtraDivPayNCIHeader.SetQuerry = Nothing
@@ -500,7 +500,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayNCITranx.assemblyName = "ObreRix"
         Me.cboCFExtraDivPayNCITranx.BackColor = System.Drawing.Color.Transparent
         Me.cboCFExtraDivPayNCITranx.ConnectionString = Nothing
-        Me.cboCFExtraDivPayNCITranx.DataType = DrateTix.FMerge_LookUp.intDataType.strData
+        Me.cboCFExtraDivPayNCITranx.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFExtraDivPayNCITranx.DecimalPoint = 0
         Me.cboCFExtraDivPayNCITranx.IncludeField = Nothing
         Me.cboCFExtraDivPayNCITranx.IncludeID = False
@@ -509,7 +509,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayNCITranx.MaxLength = Nothing
         Me.cboCFExtraDivPayNCITranx.Name = "cboCFExtraDivPayNCITranx"
         Me.cboCFExtraDivPayNCITranx.OrderBy = Nothing
-        Me.cboCFExtraDivPayNCITranx.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Database
+        Me.cboCFExtraDivPayNCITranx.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFExtraDivPayNCITranx.ReturnValue = Nothing
         Me.cboCFExtraDivPayNCITranx.RowsPerPage = 0
         Me.cboCFExtraDivPayNCITranx.SetQuerry = Nothing
@@ -527,7 +527,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayIntEntHeader.assemblyName = Nothing
         Me.cboCFExtraDivPayIntEntHeader.BackColor = System.Drawing.Color.Transparent
         Me.cboCFExtraDivPayIntEntHeader.ConnectionString = Nothing
-        Me.cboCFExtraDivPayIntEntHeader.DataType = DrateTix.FMerge_LookUp.intDataType.strData
+        Me.cboCFExtraDivPayIntEntHeader.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFExtraDivPayIntEntHeader.DecimalPoint = 0
         Me.cboCFExtraDivPayIntEntHeader.IncludeField = Nothing
         Me.cboCFExtraDivPayIntEntHeader.IncludeID = False
@@ -536,7 +536,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayIntEntHeader.MaxLength = Nothing
         Me.cboCFExtraDivPayIntEntHeader.Name = "cboCFExtraDivPayIntEntHeader"
         Me.cboCFExtraDivPayIntEntHeader.OrderBy = Nothing
-        Me.cboCFExtraDivPayIntEntHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Database
+        Me.cboCFExtraDivPayIntEntHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFExtraDivPayIntEntHeader.ReturnValue = Nothing
         Me.cboCFExtraDivPayIntEntHeader.RowsPerPage = 0
         Me.cboCFExtraDivPayIntEntHeader.SetQuerry = Nothing
@@ -564,7 +564,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayInvEntTranx.assemblyName = "ObreRix"
         Me.cboCFExtraDivPayInvEntTranx.BackColor = System.Drawing.Color.Transparent
         Me.cboCFExtraDivPayInvEntTranx.ConnectionString = Nothing
-        Me.cboCFExtraDivPayInvEntTranx.DataType = DrateTix.FMerge_LookUp.intDataType.strData
+        Me.cboCFExtraDivPayInvEntTranx.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFExtraDivPayInvEntTranx.DecimalPoint = 0
         Me.cboCFExtraDivPayInvEntTranx.IncludeField = Nothing
         Me.cboCFExtraDivPayInvEntTranx.IncludeID = False
@@ -573,7 +573,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivPayInvEntTranx.MaxLength = Nothing
         Me.cboCFExtraDivPayInvEntTranx.Name = "cboCFExtraDivPayInvEntTranx"
         Me.cboCFExtraDivPayInvEntTranx.OrderBy = Nothing
-        Me.cboCFExtraDivPayInvEntTranx.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Database
+        Me.cboCFExtraDivPayInvEntTranx.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFExtraDivPayInvEntTranx.ReturnValue = Nothing
         Me.cboCFExtraDivPayInvEntTranx.RowsPerPage = 0
         Me.cboCFExtraDivPayInvEntTranx.SetQuerry = Nothing
@@ -692,7 +692,7 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivRecInvEntCurDesc
         '
-        Me.txtCFExtraDivRecInvEntCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.strData
+        Me.txtCFExtraDivRecInvEntCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCFExtraDivRecInvEntCurDesc.Enabled = False
         Me.txtCFExtraDivRecInvEntCurDesc.Location = New System.Drawing.Point(821, 51)
         Me.txtCFExtraDivRecInvEntCurDesc.Name = "txtCFExtraDivRecInvEntCurDesc"
@@ -704,7 +704,7 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivRecInvEntCurCode
         '
-        Me.txtCFExtraDivRecInvEntCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.strData
+        Me.txtCFExtraDivRecInvEntCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCFExtraDivRecInvEntCurCode.Enabled = False
         Me.txtCFExtraDivRecInvEntCurCode.Location = New System.Drawing.Point(821, 27)
     End Sub

@@ -3,7 +3,7 @@ Imports DrateTix
 Imports FMergeBusiness.clsData
 Imports FMergeControl.clsGeneral
 Partial Public Class M_InterCoDiv_Main
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Variables"
 #End Region

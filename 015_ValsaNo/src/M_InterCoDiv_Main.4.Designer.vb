@@ -1,5 +1,5 @@
 Partial Class M_InterCoDiv_Main
-    Inherits FMergeBusiness.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -24,7 +24,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivRecAccOne.assemblyName = "ObreRix"
         Me.cboCFExtraDivRecAccOne.BackColor = System.Drawing.Color.Transparent
         Me.cboCFExtraDivRecAccOne.ConnectionString = Nothing
-        Me.cboCFExtraDivRecAccOne.DataType = DrateTix.FMerge_LookUp.intDataType.dtGeneral
+        Me.cboCFExtraDivRecAccOne.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFExtraDivRecAccOne.DecimalPoint = 0
         Me.cboCFExtraDivRecAccOne.Enabled = False
         Me.cboCFExtraDivRecAccOne.IncludeField = Nothing
@@ -34,7 +34,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivRecAccOne.MaxLength = Nothing
         Me.cboCFExtraDivRecAccOne.Name = "cboCFExtraDivRecAccOne"
         Me.cboCFExtraDivRecAccOne.OrderBy = Nothing
-        Me.cboCFExtraDivRecAccOne.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.qSetQuerry
+        Me.cboCFExtraDivRecAccOne.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFExtraDivRecAccOne.ReturnValue = Nothing
         Me.cboCFExtraDivRecAccOne.RowsPerPage = 0
         Me.cboCFExtraDivRecAccOne.SetQuerry = Nothing
@@ -62,7 +62,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboReceivingParty.assemblyName = "ObreRix"
         Me.cboReceivingParty.BackColor = System.Drawing.Color.Transparent
         Me.cboReceivingParty.ConnectionString = Nothing
-        Me.cboReceivingParty.DataType = DrateTix.FMerge_LookUp.intDataType.dtGeneral
+        Me.cboReceivingParty.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReceivingParty.DecimalPoint = 0
         Me.cboReceivingParty.Enabled = False
         Me.cboReceivingParty.IncludeField = Nothing
@@ -72,7 +72,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboReceivingParty.MaxLength = Nothing
         Me.cboReceivingParty.Name = "cboReceivingParty"
         Me.cboReceivingParty.OrderBy = Nothing
-        Me.cboReceivingParty.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.qSetQuerry
+        Me.cboReceivingParty.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReceivingParty.ReturnValue = Nothing
         Me.cboReceivingParty.RowsPerPage = 0
         Me.cboReceivingParty.SetQuerry = Nothing
@@ -100,7 +100,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivRecIntEntSubCat.assemblyName = "ObreRix"
         Me.cboCFExtraDivRecIntEntSubCat.BackColor = System.Drawing.Color.Transparent
         Me.cboCFExtraDivRecIntEntSubCat.ConnectionString = Nothing
-        Me.cboCFExtraDivRecIntEntSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.dtGeneral
+        Me.cboCFExtraDivRecIntEntSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFExtraDivRecIntEntSubCat.DecimalPoint = 0
         Me.cboCFExtraDivRecIntEntSubCat.Enabled = False
         Me.cboCFExtraDivRecIntEntSubCat.IncludeField = Nothing
@@ -110,7 +110,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivRecIntEntSubCat.MaxLength = Nothing
         Me.cboCFExtraDivRecIntEntSubCat.Name = "cboCFExtraDivRecIntEntSubCat"
         Me.cboCFExtraDivRecIntEntSubCat.OrderBy = Nothing
-        Me.cboCFExtraDivRecIntEntSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.qSetQuerry
+        Me.cboCFExtraDivRecIntEntSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFExtraDivRecIntEntSubCat.ReturnValue = Nothing
         Me.cboCFExtraDivRecIntEntSubCat.RowsPerPage = 0
         Me.cboCFExtraDivRecIntEntSubCat.SetQuerry = Nothing
@@ -132,8 +132,8 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivRecInvEntLocalAmt
         '
-        Me.txtCFExtraDivRecInvEntLocalAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegaTrue
-        Me.txtCFExtraDivRecInvEntLocalAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Value
+        Me.txtCFExtraDivRecInvEntLocalAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFExtraDivRecInvEntLocalAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFExtraDivRecInvEntLocalAmt.DecimalPoint = 13
         Me.txtCFExtraDivRecInvEntLocalAmt.Enabled = False
         Me.txtCFExtraDivRecInvEntLocalAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -148,8 +148,8 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivRecInvEntAmt
         '
-        Me.txtCFExtraDivRecInvEntAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegaTrue
-        Me.txtCFExtraDivRecInvEntAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Value
+        Me.txtCFExtraDivRecInvEntAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFExtraDivRecInvEntAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFExtraDivRecInvEntAmt.DecimalPoint = 13
         Me.txtCFExtraDivRecInvEntAmt.Enabled = False
         Me.txtCFExtraDivRecInvEntAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -164,8 +164,8 @@ Partial Class M_InterCoDiv_Main
         '
         'txtCFExtraDivRecInvEntExRate
         '
-        Me.txtCFExtraDivRecInvEntExRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegaTrue
-        Me.txtCFExtraDivRecInvEntExRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Value
+        Me.txtCFExtraDivRecInvEntExRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFExtraDivRecInvEntExRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFExtraDivRecInvEntExRate.DecimalPoint = 13
         Me.txtCFExtraDivRecInvEntExRate.Enabled = False
         Me.txtCFExtraDivRecInvEntExRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -216,7 +216,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivRecIntEntHeader.assemblyName = Nothing
         Me.cboCFExtraDivRecIntEntHeader.BackColor = System.Drawing.Color.Transparent
         Me.cboCFExtraDivRecIntEntHeader.ConnectionString = Nothing
-        Me.cboCFExtraDivRecIntEntHeader.DataType = DrateTix.FMerge_LookUp.intDataType.dtGeneral
+        Me.cboCFExtraDivRecIntEntHeader.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFExtraDivRecIntEntHeader.DecimalPoint = 0
         Me.cboCFExtraDivRecIntEntHeader.IncludeField = Nothing
         Me.cboCFExtraDivRecIntEntHeader.IncludeID = False
@@ -225,7 +225,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivRecIntEntHeader.MaxLength = Nothing
         Me.cboCFExtraDivRecIntEntHeader.Name = "cboCFExtraDivRecIntEntHeader"
         Me.cboCFExtraDivRecIntEntHeader.OrderBy = Nothing
-        Me.cboCFExtraDivRecIntEntHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.qSetQuerry
+        Me.cboCFExtraDivRecIntEntHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFExtraDivRecIntEntHeader.ReturnValue = Nothing
         Me.cboCFExtraDivRecIntEntHeader.RowsPerPage = 0
         Me.cboCFExtraDivRecIntEntHeader.SetQuerry = Nothing
@@ -253,7 +253,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivRecInvEntTranx.assemblyName = "ObreRix"
         Me.cboCFExtraDivRecInvEntTranx.BackColor = System.Drawing.Color.Transparent
         Me.cboCFExtraDivRecInvEntTranx.ConnectionString = Nothing
-        Me.cboCFExtraDivRecInvEntTranx.DataType = DrateTix.FMerge_LookUp.intDataType.dtGeneral
+        Me.cboCFExtraDivRecInvEntTranx.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFExtraDivRecInvEntTranx.DecimalPoint = 0
         Me.cboCFExtraDivRecInvEntTranx.IncludeField = Nothing
         Me.cboCFExtraDivRecInvEntTranx.IncludeID = False
@@ -262,7 +262,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboCFExtraDivRecInvEntTranx.MaxLength = Nothing
         Me.cboCFExtraDivRecInvEntTranx.Name = "cboCFExtraDivRecInvEntTranx"
         Me.cboCFExtraDivRecInvEntTranx.OrderBy = Nothing
-        Me.cboCFExtraDivRecInvEntTranx.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.qSetQuerry
+        Me.cboCFExtraDivRecInvEntTranx.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFExtraDivRecInvEntTranx.ReturnValue = Nothing
         Me.cboCFExtraDivRecInvEntTranx.RowsPerPage = 0
         Me.cboCFExtraDivRecInvEntTranx.SetQuerry = Nothing
@@ -322,7 +322,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboGroup.assemblyName = "ObreRix"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.dtGeneral
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -331,7 +331,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.qSetQuerry
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -368,7 +368,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboDeclareYear.assemblyName = "ObreRix"
         Me.cboDeclareYear.BackColor = System.Drawing.Color.Transparent
         Me.cboDeclareYear.ConnectionString = Nothing
-        Me.cboDeclareYear.DataType = DrateTix.FMerge_LookUp.intDataType.dtGeneral
+        Me.cboDeclareYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDeclareYear.DecimalPoint = 0
         Me.cboDeclareYear.Enabled = False
         Me.cboDeclareYear.IncludeField = Nothing
@@ -378,7 +378,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboDeclareYear.MaxLength = Nothing
         Me.cboDeclareYear.Name = "cboDeclareYear"
         Me.cboDeclareYear.OrderBy = Nothing
-        Me.cboDeclareYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.qSetQuerry
+        Me.cboDeclareYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDeclareYear.ReturnValue = Nothing
         Me.cboDeclareYear.RowsPerPage = 0
         Me.cboDeclareYear.SetQuerry = Nothing
@@ -395,7 +395,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboAggregate.assemblyName = "ObreRix"
         Me.cboAggregate.BackColor = System.Drawing.Color.Transparent
         Me.cboAggregate.ConnectionString = Nothing
-        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.dtGeneral
+        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAggregate.DecimalPoint = 0
         Me.cboAggregate.IncludeField = Nothing
         Me.cboAggregate.IncludeID = False
@@ -404,7 +404,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboAggregate.MaxLength = Nothing
         Me.cboAggregate.Name = "cboAggregate"
         Me.cboAggregate.OrderBy = Nothing
-        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.qSetQuerry
+        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAggregate.ReturnValue = Nothing
         Me.cboAggregate.RowsPerPage = 0
         Me.cboAggregate.SetQuerry = Nothing
@@ -426,7 +426,7 @@ Partial Class M_InterCoDiv_Main
         'txtAggregateCode2
         '
         Me.txtAggregateCode2.BackColor = System.Drawing.Color.White
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.dtGeneral
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(608, 52)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -462,7 +462,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboPercentageOfShareholding.assemblyName = "ObreRix"
         Me.cboPercentageOfShareholding.BackColor = System.Drawing.Color.Transparent
         Me.cboPercentageOfShareholding.ConnectionString = Nothing
-        Me.cboPercentageOfShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.dtGeneral
+        Me.cboPercentageOfShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPercentageOfShareholding.DecimalPoint = 0
         Me.cboPercentageOfShareholding.IncludeField = Nothing
         Me.cboPercentageOfShareholding.IncludeID = False
@@ -471,7 +471,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboPercentageOfShareholding.MaxLength = Nothing
         Me.cboPercentageOfShareholding.Name = "cboPercentageOfShareholding"
         Me.cboPercentageOfShareholding.OrderBy = Nothing
-        Me.cboPercentageOfShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.qSetQuerry
+        Me.cboPercentageOfShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPercentageOfShareholding.ReturnValue = Nothing
         Me.cboPercentageOfShareholding.RowsPerPage = 0
         Me.cboPercentageOfShareholding.SetQuerry = Nothing
@@ -488,7 +488,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboDivPaymentYear.assemblyName = "ObreRix"
         Me.cboDivPaymentYear.BackColor = System.Drawing.Color.Transparent
         Me.cboDivPaymentYear.ConnectionString = Nothing
-        Me.cboDivPaymentYear.DataType = DrateTix.FMerge_LookUp.intDataType.dtGeneral
+        Me.cboDivPaymentYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDivPaymentYear.DecimalPoint = 0
         Me.cboDivPaymentYear.Enabled = False
         Me.cboDivPaymentYear.IncludeField = Nothing
@@ -498,7 +498,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboDivPaymentYear.MaxLength = Nothing
         Me.cboDivPaymentYear.Name = "cboDivPaymentYear"
         Me.cboDivPaymentYear.OrderBy = Nothing
-        Me.cboDivPaymentYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.qSetQuerry
+        Me.cboDivPaymentYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDivPaymentYear.ReturnValue = Nothing
         Me.cboDivPaymentYear.RowsPerPage = 0
         Me.cboDivPaymentYear.SetQuerry = Nothing
@@ -525,7 +525,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboDivPaymentPeriod.assemblyName = "ObreRix"
         Me.cboDivPaymentPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboDivPaymentPeriod.ConnectionString = Nothing
-        Me.cboDivPaymentPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.dtGeneral
+        Me.cboDivPaymentPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDivPaymentPeriod.DecimalPoint = 0
         Me.cboDivPaymentPeriod.IncludeField = Nothing
         Me.cboDivPaymentPeriod.IncludeID = False
@@ -534,7 +534,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboDivPaymentPeriod.MaxLength = Nothing
         Me.cboDivPaymentPeriod.Name = "cboDivPaymentPeriod"
         Me.cboDivPaymentPeriod.OrderBy = Nothing
-        Me.cboDivPaymentPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.qSetQuerry
+        Me.cboDivPaymentPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDivPaymentPeriod.ReturnValue = Nothing
         Me.cboDivPaymentPeriod.RowsPerPage = 0
         Me.cboDivPaymentPeriod.SetQuerry = Nothing
@@ -573,7 +573,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboInvestingCo.assemblyName = "ObreRix"
         Me.cboInvestingCo.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestingCo.ConnectionString = Nothing
-        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.dtGeneral
+        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestingCo.DecimalPoint = 0
         Me.cboInvestingCo.IncludeField = Nothing
         Me.cboInvestingCo.IncludeID = False
@@ -582,7 +582,7 @@ Partial Class M_InterCoDiv_Main
         Me.cboInvestingCo.MaxLength = Nothing
         Me.cboInvestingCo.Name = "cboInvestingCo"
         Me.cboInvestingCo.OrderBy = Nothing
-        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.qSetQuerry
+        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCo.ReturnValue = Nothing
         Me.cboInvestingCo.RowsPerPage = 0
         Me.cboInvestingCo.SetQuerry = Nothing

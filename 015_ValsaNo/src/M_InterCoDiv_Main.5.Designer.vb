@@ -1,5 +1,5 @@
 Partial Class M_InterCoDiv_Main
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Public WithEvents cboEntity As DrateTix.FMerge_LookUp
     Public WithEvents lblEntity As System.Windows.Forms.Label

@@ -3,7 +3,7 @@ Imports FMerge
 Imports DrateTix
 Imports System.Threading
 Partial Public Class M_InterCoDiv_Main
-    Inherits FMerge.bsForm
+    Inherits DrateTix.bsForm
 
     ''' <summary>
     ''' Save &amp; New handler. The checks run as nested gates: user rights, two field validations,

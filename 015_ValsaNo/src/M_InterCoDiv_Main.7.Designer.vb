@@ -1,5 +1,5 @@
 Partial Class M_InterCoDiv_Main
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents bpnlCFExtraDivPay As VbPowerPack.BlendPanel
     Friend WithEvents lblCFExtraDivPayLine As System.Windows.Forms.Label

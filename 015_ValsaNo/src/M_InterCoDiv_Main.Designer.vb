@@ -299,7 +299,7 @@ Partial Public Class M_InterCoDiv_Main
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -308,7 +308,7 @@ Partial Public Class M_InterCoDiv_Main
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Nothing
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -335,7 +335,7 @@ Partial Public Class M_InterCoDiv_Main
         Me.cboDeclarePeriod.assemblyName = "ObreRix"
         Me.cboDeclarePeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboDeclarePeriod.ConnectionString = Nothing
-        Me.cboDeclarePeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboDeclarePeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDeclarePeriod.DecimalPoint = 0
         Me.cboDeclarePeriod.IncludeField = Nothing
         Me.cboDeclarePeriod.IncludeID = False
@@ -344,7 +344,7 @@ Partial Public Class M_InterCoDiv_Main
         Me.cboDeclarePeriod.MaxLength = Nothing
         Me.cboDeclarePeriod.Name = "cboDeclarePeriod"
         Me.cboDeclarePeriod.OrderBy = Nothing
-        Me.cboDeclarePeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Nothing
+        Me.cboDeclarePeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDeclarePeriod.ReturnValue = Nothing
         Me.cboDeclarePeriod.RowsPerPage = 0
         Me.cboDeclarePeriod.SetQuerry = Nothing
@@ -375,7 +375,7 @@ Partial Public Class M_InterCoDiv_Main
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(136, 29)
         Me.txtCode.MaxLength = 8
         Me.txtCode.Name = "txtCode"
@@ -385,7 +385,7 @@ Partial Public Class M_InterCoDiv_Main
         '
         'txtDesc
         '
-        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDesc.Location = New System.Drawing.Point(136, 52)
         Me.txtDesc.MaxLength = 100
         Me.txtDesc.Name = "txtDesc"
@@ -492,8 +492,8 @@ Partial Public Class M_InterCoDiv_Main
         '
         'txtExRate
         '
-        Me.txtExRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allowed
-        Me.txtExRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Rate
+        Me.txtExRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtExRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtExRate.DecimalPoint = 13
         Me.txtExRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtExRate.Location = New System.Drawing.Point(192, 169)
@@ -505,7 +505,7 @@ Partial Public Class M_InterCoDiv_Main
         '
         'txtExRateCode
         '
-        Me.txtExRateCode.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtExRateCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExRateCode.Enabled = False
         Me.txtExRateCode.Location = New System.Drawing.Point(612, 169)
         Me.txtExRateCode.Name = "txtExRateCode"
@@ -517,7 +517,7 @@ Partial Public Class M_InterCoDiv_Main
         '
         'txtExRateDesc
         '
-        Me.txtExRateDesc.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtExRateDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExRateDesc.Enabled = False
         Me.txtExRateDesc.Location = New System.Drawing.Point(686, 169)
         Me.txtExRateDesc.Name = "txtExRateDesc"
@@ -559,8 +559,8 @@ Partial Public Class M_InterCoDiv_Main
         '
         'txtTotalPropDiv
         '
-        Me.txtTotalPropDiv.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allowed
-        Me.txtTotalPropDiv.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtTotalPropDiv.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTotalPropDiv.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalPropDiv.DecimalPoint = 0
         Me.txtTotalPropDiv.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalPropDiv.Location = New System.Drawing.Point(192, 144)
@@ -588,7 +588,7 @@ Partial Public Class M_InterCoDiv_Main
         Me.cboAccNCI.assemblyName = "ObreRix"
         Me.cboAccNCI.BackColor = System.Drawing.Color.Transparent
         Me.cboAccNCI.ConnectionString = Nothing
-        Me.cboAccNCI.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboAccNCI.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAccNCI.DecimalPoint = 0
         Me.cboAccNCI.IncludeField = Nothing
         Me.cboAccNCI.IncludeID = False
@@ -597,7 +597,7 @@ Partial Public Class M_InterCoDiv_Main
         Me.cboAccNCI.MaxLength = Nothing
         Me.cboAccNCI.Name = "cboAccNCI"
         Me.cboAccNCI.OrderBy = Nothing
-        Me.cboAccNCI.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Nothing
+        Me.cboAccNCI.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAccNCI.ReturnValue = Nothing
         Me.cboAccNCI.RowsPerPage = 0
         Me.cboAccNCI.SetQuerry = Nothing
@@ -624,7 +624,7 @@ Partial Public Class M_InterCoDiv_Main
         Me.cboAccDivIncome.assemblyName = "ObreRix"
         Me.cboAccDivIncome.BackColor = System.Drawing.Color.Transparent
         Me.cboAccDivIncome.ConnectionString = Nothing
-        Me.cboAccDivIncome.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboAccDivIncome.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAccDivIncome.DecimalPoint = 0
         Me.cboAccDivIncome.IncludeField = Nothing
         Me.cboAccDivIncome.IncludeID = False
@@ -633,7 +633,7 @@ Partial Public Class M_InterCoDiv_Main
         Me.cboAccDivIncome.MaxLength = Nothing
         Me.cboAccDivIncome.Name = "cboAccDivIncome"
         Me.cboAccDivIncome.OrderBy = Nothing
-        Me.cboAccDivIncome.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Nothing
+        Me.cboAccDivIncome.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAccDivIncome.ReturnValue = Nothing
         Me.cboAccDivIncome.RowsPerPage = 0
         Me.cboAccDivIncome.SetQuerry = Nothing
@@ -660,7 +660,7 @@ Partial Public Class M_InterCoDiv_Main
         Me.cboAccDiv.assemblyName = "ObreRix"
         Me.cboAccDiv.BackColor = System.Drawing.Color.Transparent
         Me.cboAccDiv.ConnectionString = Nothing
-        Me.cboAccDiv.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboAccDiv.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAccDiv.DecimalPoint = 0
         Me.cboAccDiv.IncludeField = Nothing
         Me.cboAccDiv.IncludeID = False
@@ -669,7 +669,7 @@ Partial Public Class M_InterCoDiv_Main
         Me.cboAccDiv.MaxLength = Nothing
         Me.cboAccDiv.Name = "cboAccDiv"
         Me.cboAccDiv.OrderBy = Nothing
-        Me.cboAccDiv.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Nothing
+        Me.cboAccDiv.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAccDiv.ReturnValue = Nothing
         Me.cboAccDiv.RowsPerPage = 0
         Me.cboAccDiv.SetQuerry = Nothing
@@ -769,8 +769,8 @@ Partial Public Class M_InterCoDiv_Main
         '
         'txtOtherPayable
         '
-        Me.txtOtherPayable.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allowed
-        Me.txtOtherPayable.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtOtherPayable.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtOtherPayable.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtOtherPayable.DecimalPoint = 0
         Me.txtOtherPayable.Enabled = False
         Me.txtOtherPayable.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -784,8 +784,8 @@ Partial Public Class M_InterCoDiv_Main
         '
         'txtAmtOwing
         '
-        Me.txtAmtOwing.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allowed
-        Me.txtAmtOwing.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtAmtOwing.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtAmtOwing.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAmtOwing.DecimalPoint = 0
         Me.txtAmtOwing.Enabled = False
         Me.txtAmtOwing.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -808,8 +808,8 @@ Partial Public Class M_InterCoDiv_Main
         '
         'txtTotalAmtOwningBy
         '
-        Me.txtTotalAmtOwningBy.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allowed
-        Me.txtTotalAmtOwningBy.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtTotalAmtOwningBy.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTotalAmtOwningBy.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalAmtOwningBy.DecimalPoint = 0
         Me.txtTotalAmtOwningBy.Enabled = False
         Me.txtTotalAmtOwningBy.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_Interco_OffSetExclude_Setup
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -140,7 +140,7 @@ Partial Class M_Interco_OffSetExclude_Setup
         '
         'txtIntercoDesc
         '
-        Me.txtIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.NoFormat
+        Me.txtIntercoDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtIntercoDesc.Location = New System.Drawing.Point(131, 82)
         Me.txtIntercoDesc.MaxLength = 100
         Me.txtIntercoDesc.Name = "txtIntercoDesc"
@@ -292,7 +292,7 @@ Partial Class M_Interco_OffSetExclude_Setup
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.NoFormat
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(131, 56)
         Me.txtCode.MaxLength = 10
         Me.txtCode.Name = "txtCode"

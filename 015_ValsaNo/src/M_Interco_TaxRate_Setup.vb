@@ -3,7 +3,7 @@ Imports DrateTix
 Imports DrateTix.clsExtend
 
 Public Class M_Interco_TaxRate_Setup
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 #Region "Properties/Variable"
     Dim pclsInterco_TaxRate_Setup As New clsInterco_TaxRate_Setup
     Dim sFinCode As String = ""

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_Interco_TaxRate_SetupDetail
-    Inherits FMergeBusiness.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -134,7 +134,7 @@ Partial Class M_Interco_TaxRate_SetupDetail
         'txtYear
         '
         Me.txtYear.BackColor = System.Drawing.Color.White
-        Me.txtYear.DataType = DrateTix.FMerge_TextBox.intDataType.Character
+        Me.txtYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtYear.Enabled = False
         Me.txtYear.Location = New System.Drawing.Point(114, 38)
         Me.txtYear.MaxLength = 100
@@ -163,8 +163,8 @@ Partial Class M_Interco_TaxRate_SetupDetail
         '
         'numDefaultTaxRate
         '
-        Me.numDefaultTaxRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.None
-        Me.numDefaultTaxRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Double
+        Me.numDefaultTaxRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numDefaultTaxRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDefaultTaxRate.DecimalPoint = 6
         Me.numDefaultTaxRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDefaultTaxRate.Location = New System.Drawing.Point(114, 63)

@@ -114,8 +114,8 @@ Partial Class M_InvTELNODORSetup_Disp
         '
         'txtURPRecongBF
         '
-        Me.txtURPRecongBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Neg
-        Me.txtURPRecongBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer_Data
+        Me.txtURPRecongBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtURPRecongBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtURPRecongBF.DecimalPoint = 0
         Me.txtURPRecongBF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtURPRecongBF.Location = New System.Drawing.Point(366, 190)
@@ -127,8 +127,8 @@ Partial Class M_InvTELNODORSetup_Disp
         '
         'txtUnrealProfBF
         '
-        Me.txtUnrealProfBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Neg
-        Me.txtUnrealProfBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer_Data
+        Me.txtUnrealProfBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtUnrealProfBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtUnrealProfBF.DecimalPoint = 0
         Me.txtUnrealProfBF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtUnrealProfBF.Location = New System.Drawing.Point(366, 140)
@@ -183,8 +183,8 @@ Partial Class M_InvTELNODORSetup_Disp
         '
         'txtUnrealProfRecong
         '
-        Me.txtUnrealProfRecong.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Neg
-        Me.txtUnrealProfRecong.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer_Data
+        Me.txtUnrealProfRecong.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtUnrealProfRecong.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtUnrealProfRecong.DecimalPoint = 0
         Me.txtUnrealProfRecong.Enabled = False
         Me.txtUnrealProfRecong.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -244,8 +244,8 @@ Partial Class M_InvTELNODORSetup_Disp
         '
         'txtPercentage
         '
-        Me.txtPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Neg
-        Me.txtPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer_Data
+        Me.txtPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtPercentage.DecimalPoint = 0
         Me.txtPercentage.Enabled = False
         Me.txtPercentage.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

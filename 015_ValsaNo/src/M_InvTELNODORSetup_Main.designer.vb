@@ -243,7 +243,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboBuyingEntity.assemblyName = "ObreRix"
         Me.cboBuyingEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboBuyingEntity.ConnectionString = Nothing
-        Me.cboBuyingEntity.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboBuyingEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBuyingEntity.DecimalPoint = 0
         Me.cboBuyingEntity.IncludeField = Nothing
         Me.cboBuyingEntity.IncludeID = False
@@ -252,7 +252,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboBuyingEntity.MaxLength = Nothing
         Me.cboBuyingEntity.Name = "cboBuyingEntity"
         Me.cboBuyingEntity.OrderBy = Nothing
-        Me.cboBuyingEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboBuyingEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBuyingEntity.ReturnValue = Nothing
         Me.cboBuyingEntity.RowsPerPage = 0
         Me.cboBuyingEntity.SetQuerry = Nothing
@@ -279,7 +279,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboSellingEntity.assemblyName = "ObreRix"
         Me.cboSellingEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboSellingEntity.ConnectionString = Nothing
-        Me.cboSellingEntity.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboSellingEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSellingEntity.DecimalPoint = 0
         Me.cboSellingEntity.IncludeField = Nothing
         Me.cboSellingEntity.IncludeID = False
@@ -288,7 +288,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboSellingEntity.MaxLength = Nothing
         Me.cboSellingEntity.Name = "cboSellingEntity"
         Me.cboSellingEntity.OrderBy = Nothing
-        Me.cboSellingEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboSellingEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSellingEntity.ReturnValue = Nothing
         Me.cboSellingEntity.RowsPerPage = 0
         Me.cboSellingEntity.SetQuerry = Nothing
@@ -315,7 +315,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.Enabled = False
         Me.cboPeriod.IncludeField = Nothing
@@ -325,7 +325,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -356,7 +356,7 @@ Partial Class M_InvTELNODORSetup_Main
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.FMerge_String
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(106, 28)
         Me.txtCode.MaxLength = 8
         Me.txtCode.Name = "txtCode"
@@ -366,7 +366,7 @@ Partial Class M_InvTELNODORSetup_Main
         '
         'txtDesc
         '
-        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.FMerge_String
+        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDesc.Location = New System.Drawing.Point(106, 51)
         Me.txtDesc.MaxLength = 100
         Me.txtDesc.Name = "txtDesc"
@@ -478,7 +478,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboTaxExpRealisation.assemblyName = "ObreRix"
         Me.cboTaxExpRealisation.BackColor = System.Drawing.Color.Transparent
         Me.cboTaxExpRealisation.ConnectionString = Nothing
-        Me.cboTaxExpRealisation.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboTaxExpRealisation.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTaxExpRealisation.DecimalPoint = 0
         Me.cboTaxExpRealisation.IncludeField = Nothing
         Me.cboTaxExpRealisation.IncludeID = False
@@ -487,7 +487,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboTaxExpRealisation.MaxLength = Nothing
         Me.cboTaxExpRealisation.Name = "cboTaxExpRealisation"
         Me.cboTaxExpRealisation.OrderBy = Nothing
-        Me.cboTaxExpRealisation.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboTaxExpRealisation.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTaxExpRealisation.ReturnValue = Nothing
         Me.cboTaxExpRealisation.RowsPerPage = 0
         Me.cboTaxExpRealisation.SetQuerry = Nothing
@@ -498,8 +498,8 @@ Partial Class M_InvTELNODORSetup_Main
         '
         'txtDeferTax
         '
-        Me.txtDeferTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.FMerge_Positive
-        Me.txtDeferTax.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtDeferTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtDeferTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDeferTax.DecimalPoint = 0
         Me.txtDeferTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDeferTax.Location = New System.Drawing.Point(573, 263)
@@ -521,8 +521,8 @@ Partial Class M_InvTELNODORSetup_Main
         '
         'txtUnrealProf
         '
-        Me.txtUnrealProf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.FMerge_Negative
-        Me.txtUnrealProf.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtUnrealProf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtUnrealProf.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtUnrealProf.DecimalPoint = 0
         Me.txtUnrealProf.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtUnrealProf.Location = New System.Drawing.Point(573, 190)
@@ -584,8 +584,8 @@ Partial Class M_InvTELNODORSetup_Main
         '
         'txtUnrealProfReconBF
         '
-        Me.txtUnrealProfReconBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.FMerge_Positive
-        Me.txtUnrealProfReconBF.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtUnrealProfReconBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtUnrealProfReconBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtUnrealProfReconBF.DecimalPoint = 0
         Me.txtUnrealProfReconBF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtUnrealProfReconBF.Location = New System.Drawing.Point(573, 215)
@@ -597,8 +597,8 @@ Partial Class M_InvTELNODORSetup_Main
         '
         'txtAccProjectCostBf
         '
-        Me.txtAccProjectCostBf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.FMerge_Negative
-        Me.txtAccProjectCostBf.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtAccProjectCostBf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtAccProjectCostBf.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAccProjectCostBf.DecimalPoint = 0
         Me.txtAccProjectCostBf.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAccProjectCostBf.Location = New System.Drawing.Point(573, 115)
@@ -610,8 +610,8 @@ Partial Class M_InvTELNODORSetup_Main
         '
         'txtEstProjectCostBf
         '
-        Me.txtEstProjectCostBf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.FMerge_Negative
-        Me.txtEstProjectCostBf.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtEstProjectCostBf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtEstProjectCostBf.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtEstProjectCostBf.DecimalPoint = 0
         Me.txtEstProjectCostBf.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtEstProjectCostBf.Location = New System.Drawing.Point(573, 90)
@@ -623,8 +623,8 @@ Partial Class M_InvTELNODORSetup_Main
         '
         'txtAccProjectSalesBf
         '
-        Me.txtAccProjectSalesBf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.FMerge_Negative
-        Me.txtAccProjectSalesBf.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtAccProjectSalesBf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtAccProjectSalesBf.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAccProjectSalesBf.DecimalPoint = 0
         Me.txtAccProjectSalesBf.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAccProjectSalesBf.Location = New System.Drawing.Point(573, 65)
@@ -636,8 +636,8 @@ Partial Class M_InvTELNODORSetup_Main
         '
         'txtEstProjectValueBf
         '
-        Me.txtEstProjectValueBf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.FMerge_Negative
-        Me.txtEstProjectValueBf.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtEstProjectValueBf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtEstProjectValueBf.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtEstProjectValueBf.DecimalPoint = 0
         Me.txtEstProjectValueBf.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtEstProjectValueBf.Location = New System.Drawing.Point(573, 40)
@@ -665,7 +665,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboTaxExp.assemblyName = "ObreRix"
         Me.cboTaxExp.BackColor = System.Drawing.Color.Transparent
         Me.cboTaxExp.ConnectionString = Nothing
-        Me.cboTaxExp.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboTaxExp.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTaxExp.DecimalPoint = 0
         Me.cboTaxExp.IncludeField = Nothing
         Me.cboTaxExp.IncludeID = False
@@ -674,7 +674,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboTaxExp.MaxLength = Nothing
         Me.cboTaxExp.Name = "cboTaxExp"
         Me.cboTaxExp.OrderBy = Nothing
-        Me.cboTaxExp.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboTaxExp.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTaxExp.ReturnValue = Nothing
         Me.cboTaxExp.RowsPerPage = 0
         Me.cboTaxExp.SetQuerry = Nothing
@@ -691,7 +691,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboDeferTax.assemblyName = "ObreRix"
         Me.cboDeferTax.BackColor = System.Drawing.Color.Transparent
         Me.cboDeferTax.ConnectionString = Nothing
-        Me.cboDeferTax.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboDeferTax.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDeferTax.DecimalPoint = 0
         Me.cboDeferTax.IncludeField = Nothing
         Me.cboDeferTax.IncludeID = False
@@ -700,7 +700,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboDeferTax.MaxLength = Nothing
         Me.cboDeferTax.Name = "cboDeferTax"
         Me.cboDeferTax.OrderBy = Nothing
-        Me.cboDeferTax.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboDeferTax.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDeferTax.ReturnValue = Nothing
         Me.cboDeferTax.RowsPerPage = 0
         Me.cboDeferTax.SetQuerry = Nothing
@@ -717,7 +717,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboTaxRateCategory.assemblyName = "ValsaNo"
         Me.cboTaxRateCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboTaxRateCategory.ConnectionString = Nothing
-        Me.cboTaxRateCategory.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboTaxRateCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTaxRateCategory.DecimalPoint = 0
         Me.cboTaxRateCategory.IncludeField = Nothing
         Me.cboTaxRateCategory.IncludeID = False
@@ -726,7 +726,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboTaxRateCategory.MaxLength = Nothing
         Me.cboTaxRateCategory.Name = "cboTaxRateCategory"
         Me.cboTaxRateCategory.OrderBy = Nothing
-        Me.cboTaxRateCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboTaxRateCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTaxRateCategory.ReturnValue = Nothing
         Me.cboTaxRateCategory.RowsPerPage = 0
         Me.cboTaxRateCategory.SetQuerry = Nothing
@@ -743,7 +743,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboUnrealProf.assemblyName = "ObreRix"
         Me.cboUnrealProf.BackColor = System.Drawing.Color.Transparent
         Me.cboUnrealProf.ConnectionString = Nothing
-        Me.cboUnrealProf.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboUnrealProf.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboUnrealProf.DecimalPoint = 0
         Me.cboUnrealProf.IncludeField = Nothing
         Me.cboUnrealProf.IncludeID = False
@@ -752,7 +752,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboUnrealProf.MaxLength = Nothing
         Me.cboUnrealProf.Name = "cboUnrealProf"
         Me.cboUnrealProf.OrderBy = Nothing
-        Me.cboUnrealProf.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboUnrealProf.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboUnrealProf.ReturnValue = Nothing
         Me.cboUnrealProf.RowsPerPage = 0
         Me.cboUnrealProf.SetQuerry = Nothing
@@ -799,7 +799,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboPurchaseOriCost.assemblyName = "ObreRix"
         Me.cboPurchaseOriCost.BackColor = System.Drawing.Color.Transparent
         Me.cboPurchaseOriCost.ConnectionString = Nothing
-        Me.cboPurchaseOriCost.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboPurchaseOriCost.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPurchaseOriCost.DecimalPoint = 0
         Me.cboPurchaseOriCost.IncludeField = Nothing
         Me.cboPurchaseOriCost.IncludeID = False
@@ -808,7 +808,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboPurchaseOriCost.MaxLength = Nothing
         Me.cboPurchaseOriCost.Name = "cboPurchaseOriCost"
         Me.cboPurchaseOriCost.OrderBy = Nothing
-        Me.cboPurchaseOriCost.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboPurchaseOriCost.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPurchaseOriCost.ReturnValue = Nothing
         Me.cboPurchaseOriCost.RowsPerPage = 0
         Me.cboPurchaseOriCost.SetQuerry = Nothing
@@ -825,7 +825,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboSales.assemblyName = "ObreRix"
         Me.cboSales.BackColor = System.Drawing.Color.Transparent
         Me.cboSales.ConnectionString = Nothing
-        Me.cboSales.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboSales.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSales.DecimalPoint = 0
         Me.cboSales.IncludeField = Nothing
         Me.cboSales.IncludeID = False
@@ -834,7 +834,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboSales.MaxLength = Nothing
         Me.cboSales.Name = "cboSales"
         Me.cboSales.OrderBy = Nothing
-        Me.cboSales.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboSales.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSales.ReturnValue = Nothing
         Me.cboSales.RowsPerPage = 0
         Me.cboSales.SetQuerry = Nothing
@@ -988,7 +988,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboTranxYearFilter.assemblyName = "ObreRix"
         Me.cboTranxYearFilter.BackColor = System.Drawing.Color.Transparent
         Me.cboTranxYearFilter.ConnectionString = Nothing
-        Me.cboTranxYearFilter.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboTranxYearFilter.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTranxYearFilter.DecimalPoint = 0
         Me.cboTranxYearFilter.IncludeField = Nothing
         Me.cboTranxYearFilter.IncludeID = False
@@ -997,7 +997,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboTranxYearFilter.MaxLength = Nothing
         Me.cboTranxYearFilter.Name = "cboTranxYearFilter"
         Me.cboTranxYearFilter.OrderBy = Nothing
-        Me.cboTranxYearFilter.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboTranxYearFilter.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTranxYearFilter.ReturnValue = Nothing
         Me.cboTranxYearFilter.RowsPerPage = 0
         Me.cboTranxYearFilter.SetQuerry = Nothing
@@ -1115,7 +1115,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboSalesYearFilter.assemblyName = "ObreRix"
         Me.cboSalesYearFilter.BackColor = System.Drawing.Color.Transparent
         Me.cboSalesYearFilter.ConnectionString = Nothing
-        Me.cboSalesYearFilter.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboSalesYearFilter.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSalesYearFilter.DecimalPoint = 0
         Me.cboSalesYearFilter.IncludeField = Nothing
         Me.cboSalesYearFilter.IncludeID = False
@@ -1124,7 +1124,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboSalesYearFilter.MaxLength = Nothing
         Me.cboSalesYearFilter.Name = "cboSalesYearFilter"
         Me.cboSalesYearFilter.OrderBy = Nothing
-        Me.cboSalesYearFilter.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboSalesYearFilter.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSalesYearFilter.ReturnValue = Nothing
         Me.cboSalesYearFilter.RowsPerPage = 0
         Me.cboSalesYearFilter.SetQuerry = Nothing
@@ -1242,7 +1242,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboCostYearFilter.assemblyName = "ObreRix"
         Me.cboCostYearFilter.BackColor = System.Drawing.Color.Transparent
         Me.cboCostYearFilter.ConnectionString = Nothing
-        Me.cboCostYearFilter.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboCostYearFilter.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCostYearFilter.DecimalPoint = 0
         Me.cboCostYearFilter.IncludeField = Nothing
         Me.cboCostYearFilter.IncludeID = False
@@ -1251,7 +1251,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboCostYearFilter.MaxLength = Nothing
         Me.cboCostYearFilter.Name = "cboCostYearFilter"
         Me.cboCostYearFilter.OrderBy = Nothing
-        Me.cboCostYearFilter.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboCostYearFilter.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCostYearFilter.ReturnValue = Nothing
         Me.cboCostYearFilter.RowsPerPage = 0
         Me.cboCostYearFilter.SetQuerry = Nothing
@@ -1369,7 +1369,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboUnrealProfYearFilter.assemblyName = "ObreRix"
         Me.cboUnrealProfYearFilter.BackColor = System.Drawing.Color.Transparent
         Me.cboUnrealProfYearFilter.ConnectionString = Nothing
-        Me.cboUnrealProfYearFilter.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboUnrealProfYearFilter.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboUnrealProfYearFilter.DecimalPoint = 0
         Me.cboUnrealProfYearFilter.IncludeField = Nothing
         Me.cboUnrealProfYearFilter.IncludeID = False
@@ -1378,7 +1378,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboUnrealProfYearFilter.MaxLength = Nothing
         Me.cboUnrealProfYearFilter.Name = "cboUnrealProfYearFilter"
         Me.cboUnrealProfYearFilter.OrderBy = Nothing
-        Me.cboUnrealProfYearFilter.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboUnrealProfYearFilter.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboUnrealProfYearFilter.ReturnValue = Nothing
         Me.cboUnrealProfYearFilter.RowsPerPage = 0
         Me.cboUnrealProfYearFilter.SetQuerry = Nothing
@@ -1528,7 +1528,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboDTAYearFilter.assemblyName = "ObreRix"
         Me.cboDTAYearFilter.BackColor = System.Drawing.Color.Transparent
         Me.cboDTAYearFilter.ConnectionString = Nothing
-        Me.cboDTAYearFilter.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboDTAYearFilter.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDTAYearFilter.DecimalPoint = 0
         Me.cboDTAYearFilter.IncludeField = Nothing
         Me.cboDTAYearFilter.IncludeID = False
@@ -1537,7 +1537,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboDTAYearFilter.MaxLength = Nothing
         Me.cboDTAYearFilter.Name = "cboDTAYearFilter"
         Me.cboDTAYearFilter.OrderBy = Nothing
-        Me.cboDTAYearFilter.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboDTAYearFilter.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDTAYearFilter.ReturnValue = Nothing
         Me.cboDTAYearFilter.RowsPerPage = 0
         Me.cboDTAYearFilter.SetQuerry = Nothing
@@ -1655,7 +1655,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboDispYearFilter.assemblyName = "ObreRix"
         Me.cboDispYearFilter.BackColor = System.Drawing.Color.Transparent
         Me.cboDispYearFilter.ConnectionString = Nothing
-        Me.cboDispYearFilter.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboDispYearFilter.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDispYearFilter.DecimalPoint = 0
         Me.cboDispYearFilter.IncludeField = Nothing
         Me.cboDispYearFilter.IncludeID = False
@@ -1664,7 +1664,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboDispYearFilter.MaxLength = Nothing
         Me.cboDispYearFilter.Name = "cboDispYearFilter"
         Me.cboDispYearFilter.OrderBy = Nothing
-        Me.cboDispYearFilter.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboDispYearFilter.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDispYearFilter.ReturnValue = Nothing
         Me.cboDispYearFilter.RowsPerPage = 0
         Me.cboDispYearFilter.SetQuerry = Nothing
@@ -1718,7 +1718,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboInvestingCo.assemblyName = "ObreRix"
         Me.cboInvestingCo.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestingCo.ConnectionString = Nothing
-        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestingCo.DecimalPoint = 0
         Me.cboInvestingCo.IncludeField = Nothing
         Me.cboInvestingCo.IncludeID = False
@@ -1727,7 +1727,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboInvestingCo.MaxLength = Nothing
         Me.cboInvestingCo.Name = "cboInvestingCo"
         Me.cboInvestingCo.OrderBy = Nothing
-        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCo.ReturnValue = Nothing
         Me.cboInvestingCo.RowsPerPage = 0
         Me.cboInvestingCo.SetQuerry = Nothing
@@ -1764,7 +1764,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboYear.assemblyName = "ObreRix"
         Me.cboYear.BackColor = System.Drawing.Color.Transparent
         Me.cboYear.ConnectionString = Nothing
-        Me.cboYear.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboYear.DecimalPoint = 0
         Me.cboYear.Enabled = False
         Me.cboYear.IncludeField = Nothing
@@ -1774,7 +1774,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboYear.MaxLength = Nothing
         Me.cboYear.Name = "cboYear"
         Me.cboYear.OrderBy = Nothing
-        Me.cboYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboYear.ReturnValue = Nothing
         Me.cboYear.RowsPerPage = 0
         Me.cboYear.SetQuerry = Nothing
@@ -1791,7 +1791,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboLinkSetup.assemblyName = "ValsaNo"
         Me.cboLinkSetup.BackColor = System.Drawing.Color.Transparent
         Me.cboLinkSetup.ConnectionString = Nothing
-        Me.cboLinkSetup.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboLinkSetup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLinkSetup.DecimalPoint = 0
         Me.cboLinkSetup.IncludeField = Nothing
         Me.cboLinkSetup.IncludeID = False
@@ -1800,7 +1800,7 @@ Partial Class M_InvTELNODORSetup_Main
         Me.cboLinkSetup.MaxLength = Nothing
         Me.cboLinkSetup.Name = "cboLinkSetup"
         Me.cboLinkSetup.OrderBy = Nothing
-        Me.cboLinkSetup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboLinkSetup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLinkSetup.ReturnValue = Nothing
         Me.cboLinkSetup.RowsPerPage = 0
         Me.cboLinkSetup.SetQuerry = Nothing

@@ -233,7 +233,7 @@ Partial Class M_InvTranSetup_Disp
         Me.cboTaxExpRealisation.assemblyName = "ObreRix"
         Me.cboTaxExpRealisation.BackColor = System.Drawing.Color.Transparent
         Me.cboTaxExpRealisation.ConnectionString = Nothing
-        Me.cboTaxExpRealisation.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboTaxExpRealisation.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTaxExpRealisation.DecimalPoint = 0
         Me.cboTaxExpRealisation.IncludeField = Nothing
         Me.cboTaxExpRealisation.IncludeID = False
@@ -262,8 +262,8 @@ Partial Class M_InvTranSetup_Disp
         '
         'txtTaxRealisationUnRealProf
         '
-        Me.txtTaxRealisationUnRealProf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowZero
-        Me.txtTaxRealisationUnRealProf.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtTaxRealisationUnRealProf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTaxRealisationUnRealProf.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTaxRealisationUnRealProf.DecimalPoint = 0
         Me.txtTaxRealisationUnRealProf.Enabled = False
         Me.txtTaxRealisationUnRealProf.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -278,8 +278,8 @@ Partial Class M_InvTranSetup_Disp
         '
         'txtAccAmortised
         '
-        Me.txtAccAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtAccAmortised.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtAccAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtAccAmortised.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAccAmortised.DecimalPoint = 0
         Me.txtAccAmortised.Enabled = False
         Me.txtAccAmortised.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -294,8 +294,8 @@ Partial Class M_InvTranSetup_Disp
         '
         'txtRealisationUnRealProf
         '
-        Me.txtRealisationUnRealProf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtRealisationUnRealProf.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtRealisationUnRealProf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtRealisationUnRealProf.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtRealisationUnRealProf.DecimalPoint = 0
         Me.txtRealisationUnRealProf.Enabled = False
         Me.txtRealisationUnRealProf.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -392,8 +392,8 @@ Partial Class M_InvTranSetup_Disp
         '
         'txtOriGain
         '
-        Me.txtOriGain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtOriGain.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtOriGain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtOriGain.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtOriGain.DecimalPoint = 0
         Me.txtOriGain.Enabled = False
         Me.txtOriGain.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -408,8 +408,8 @@ Partial Class M_InvTranSetup_Disp
         '
         'txtUnProfCostDispProceed
         '
-        Me.txtUnProfCostDispProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtUnProfCostDispProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtUnProfCostDispProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtUnProfCostDispProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtUnProfCostDispProceed.DecimalPoint = 0
         Me.txtUnProfCostDispProceed.Enabled = False
         Me.txtUnProfCostDispProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -424,8 +424,8 @@ Partial Class M_InvTranSetup_Disp
         '
         'txtOriAccDepn
         '
-        Me.txtOriAccDepn.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtOriAccDepn.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtOriAccDepn.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtOriAccDepn.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtOriAccDepn.DecimalPoint = 0
         Me.txtOriAccDepn.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtOriAccDepn.Location = New System.Drawing.Point(422, 260)
@@ -437,8 +437,8 @@ Partial Class M_InvTranSetup_Disp
         '
         'txtPurchaseDispProceed
         '
-        Me.txtPurchaseDispProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtPurchaseDispProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtPurchaseDispProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtPurchaseDispProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPurchaseDispProceed.DecimalPoint = 0
         Me.txtPurchaseDispProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPurchaseDispProceed.Location = New System.Drawing.Point(422, 208)
@@ -450,8 +450,8 @@ Partial Class M_InvTranSetup_Disp
         '
         'txtSalesOriCost
         '
-        Me.txtSalesOriCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtSalesOriCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtSalesOriCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSalesOriCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSalesOriCost.DecimalPoint = 0
         Me.txtSalesOriCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSalesOriCost.Location = New System.Drawing.Point(422, 182)
@@ -479,7 +479,7 @@ Partial Class M_InvTranSetup_Disp
         Me.cboDeferTax.assemblyName = "ObreRix"
         Me.cboDeferTax.BackColor = System.Drawing.Color.Transparent
         Me.cboDeferTax.ConnectionString = Nothing
-        Me.cboDeferTax.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboDeferTax.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDeferTax.DecimalPoint = 0
         Me.cboDeferTax.IncludeField = Nothing
         Me.cboDeferTax.IncludeID = False
@@ -515,7 +515,7 @@ Partial Class M_InvTranSetup_Disp
         Me.cboAccDepn.assemblyName = "ObreRix"
         Me.cboAccDepn.BackColor = System.Drawing.Color.Transparent
         Me.cboAccDepn.ConnectionString = Nothing
-        Me.cboAccDepn.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboAccDepn.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAccDepn.DecimalPoint = 0
         Me.cboAccDepn.Enabled = False
         Me.cboAccDepn.IncludeField = Nothing
@@ -542,7 +542,7 @@ Partial Class M_InvTranSetup_Disp
         Me.cboGainLossDisp.assemblyName = "ObreRix"
         Me.cboGainLossDisp.BackColor = System.Drawing.Color.Transparent
         Me.cboGainLossDisp.ConnectionString = Nothing
-        Me.cboGainLossDisp.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboGainLossDisp.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGainLossDisp.DecimalPoint = 0
         Me.cboGainLossDisp.IncludeField = Nothing
         Me.cboGainLossDisp.IncludeID = False
@@ -588,7 +588,7 @@ Partial Class M_InvTranSetup_Disp
         Me.cboPPECost.assemblyName = "ObreRix"
         Me.cboPPECost.BackColor = System.Drawing.Color.Transparent
         Me.cboPPECost.ConnectionString = Nothing
-        Me.cboPPECost.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboPPECost.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPPECost.DecimalPoint = 0
         Me.cboPPECost.IncludeField = Nothing
         Me.cboPPECost.IncludeID = False
@@ -681,8 +681,8 @@ Partial Class M_InvTranSetup_Disp
         '
         'txtVariance
         '
-        Me.txtVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtVariance.DecimalPoint = 0
         Me.txtVariance.Enabled = False
         Me.txtVariance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -695,8 +695,8 @@ Partial Class M_InvTranSetup_Disp
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalCredit.DecimalPoint = 0
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -709,8 +709,8 @@ Partial Class M_InvTranSetup_Disp
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalDebit.DecimalPoint = 0
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -828,7 +828,7 @@ Partial Class M_InvTranSetup_Disp
         '
         'txtEditAdjPeriod
         '
-        Me.txtEditAdjPeriod.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtEditAdjPeriod.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEditAdjPeriod.Enabled = False
         Me.txtEditAdjPeriod.Location = New System.Drawing.Point(137, 76)
         Me.txtEditAdjPeriod.Name = "txtEditAdjPeriod"
@@ -838,7 +838,7 @@ Partial Class M_InvTranSetup_Disp
         '
         'txtEditAdjYear
         '
-        Me.txtEditAdjYear.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtEditAdjYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEditAdjYear.Enabled = False
         Me.txtEditAdjYear.Location = New System.Drawing.Point(137, 49)
         Me.txtEditAdjYear.Name = "txtEditAdjYear"

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_InvTranSetup_EditAdj
-    Inherits ValsaNo.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -246,8 +246,8 @@ Partial Class M_InvTranSetup_EditAdj
         '
         'txtDeferTax
         '
-        Me.txtDeferTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NoNegative
-        Me.txtDeferTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtDeferTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtDeferTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDeferTax.DecimalPoint = 0
         Me.txtDeferTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDeferTax.Location = New System.Drawing.Point(521, 203)
@@ -259,8 +259,8 @@ Partial Class M_InvTranSetup_EditAdj
         '
         'txtTaxRateCategory
         '
-        Me.txtTaxRateCategory.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtTaxRateCategory.DataType = DrateTix.FMerge_NumberBox.intDataType.Rate
+        Me.txtTaxRateCategory.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTaxRateCategory.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTaxRateCategory.DecimalPoint = 5
         Me.txtTaxRateCategory.Enabled = False
         Me.txtTaxRateCategory.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -273,8 +273,8 @@ Partial Class M_InvTranSetup_EditAdj
         '
         'txtUnrealProf
         '
-        Me.txtUnrealProf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtUnrealProf.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtUnrealProf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtUnrealProf.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtUnrealProf.DecimalPoint = 0
         Me.txtUnrealProf.Enabled = False
         Me.txtUnrealProf.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -289,8 +289,8 @@ Partial Class M_InvTranSetup_EditAdj
         '
         'txtNetVal
         '
-        Me.txtNetVal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtNetVal.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtNetVal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtNetVal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtNetVal.DecimalPoint = 0
         Me.txtNetVal.Enabled = False
         Me.txtNetVal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -305,8 +305,8 @@ Partial Class M_InvTranSetup_EditAdj
         '
         'txtOriAccDepn
         '
-        Me.txtOriAccDepn.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NoNegative
-        Me.txtOriAccDepn.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtOriAccDepn.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtOriAccDepn.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtOriAccDepn.DecimalPoint = 0
         Me.txtOriAccDepn.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtOriAccDepn.Location = New System.Drawing.Point(521, 84)
@@ -318,8 +318,8 @@ Partial Class M_InvTranSetup_EditAdj
         '
         'txtPurchaseOriCost
         '
-        Me.txtPurchaseOriCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NoNegative
-        Me.txtPurchaseOriCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtPurchaseOriCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtPurchaseOriCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPurchaseOriCost.DecimalPoint = 0
         Me.txtPurchaseOriCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPurchaseOriCost.Location = New System.Drawing.Point(521, 58)
@@ -331,8 +331,8 @@ Partial Class M_InvTranSetup_EditAdj
         '
         'txtSalesDisposalProceed
         '
-        Me.txtSalesDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NoNegative
-        Me.txtSalesDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtSalesDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtSalesDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSalesDisposalProceed.DecimalPoint = 0
         Me.txtSalesDisposalProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSalesDisposalProceed.Location = New System.Drawing.Point(521, 31)
@@ -360,7 +360,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboAccDepn.assemblyName = "ObreRix"
         Me.cboAccDepn.BackColor = System.Drawing.Color.Transparent
         Me.cboAccDepn.ConnectionString = Nothing
-        Me.cboAccDepn.DataType = DrateTix.FMerge_LookUp.intDataType.Description
+        Me.cboAccDepn.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAccDepn.DecimalPoint = 0
         Me.cboAccDepn.IncludeField = Nothing
         Me.cboAccDepn.IncludeID = False
@@ -369,7 +369,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboAccDepn.MaxLength = Nothing
         Me.cboAccDepn.Name = "cboAccDepn"
         Me.cboAccDepn.OrderBy = Nothing
-        Me.cboAccDepn.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboAccDepn.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAccDepn.ReturnValue = Nothing
         Me.cboAccDepn.RowsPerPage = 0
         Me.cboAccDepn.SetQuerry = Nothing
@@ -386,7 +386,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboDepn.assemblyName = "ObreRix"
         Me.cboDepn.BackColor = System.Drawing.Color.Transparent
         Me.cboDepn.ConnectionString = Nothing
-        Me.cboDepn.DataType = DrateTix.FMerge_LookUp.intDataType.Description
+        Me.cboDepn.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDepn.DecimalPoint = 0
         Me.cboDepn.IncludeField = Nothing
         Me.cboDepn.IncludeID = False
@@ -395,7 +395,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboDepn.MaxLength = Nothing
         Me.cboDepn.Name = "cboDepn"
         Me.cboDepn.OrderBy = Nothing
-        Me.cboDepn.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboDepn.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDepn.ReturnValue = Nothing
         Me.cboDepn.RowsPerPage = 0
         Me.cboDepn.SetQuerry = Nothing
@@ -412,7 +412,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboTaxExp.assemblyName = "ObreRix"
         Me.cboTaxExp.BackColor = System.Drawing.Color.Transparent
         Me.cboTaxExp.ConnectionString = Nothing
-        Me.cboTaxExp.DataType = DrateTix.FMerge_LookUp.intDataType.Description
+        Me.cboTaxExp.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTaxExp.DecimalPoint = 0
         Me.cboTaxExp.IncludeField = Nothing
         Me.cboTaxExp.IncludeID = False
@@ -421,7 +421,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboTaxExp.MaxLength = Nothing
         Me.cboTaxExp.Name = "cboTaxExp"
         Me.cboTaxExp.OrderBy = Nothing
-        Me.cboTaxExp.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboTaxExp.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTaxExp.ReturnValue = Nothing
         Me.cboTaxExp.RowsPerPage = 0
         Me.cboTaxExp.SetQuerry = Nothing
@@ -438,7 +438,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboDeferTax.assemblyName = "ObreRix"
         Me.cboDeferTax.BackColor = System.Drawing.Color.Transparent
         Me.cboDeferTax.ConnectionString = Nothing
-        Me.cboDeferTax.DataType = DrateTix.FMerge_LookUp.intDataType.Description
+        Me.cboDeferTax.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDeferTax.DecimalPoint = 0
         Me.cboDeferTax.IncludeField = Nothing
         Me.cboDeferTax.IncludeID = False
@@ -447,7 +447,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboDeferTax.MaxLength = Nothing
         Me.cboDeferTax.Name = "cboDeferTax"
         Me.cboDeferTax.OrderBy = Nothing
-        Me.cboDeferTax.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboDeferTax.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDeferTax.ReturnValue = Nothing
         Me.cboDeferTax.RowsPerPage = 0
         Me.cboDeferTax.SetQuerry = Nothing
@@ -464,7 +464,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboTaxRateCategory.assemblyName = "ValsaNo"
         Me.cboTaxRateCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboTaxRateCategory.ConnectionString = Nothing
-        Me.cboTaxRateCategory.DataType = DrateTix.FMerge_LookUp.intDataType.Description
+        Me.cboTaxRateCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTaxRateCategory.DecimalPoint = 0
         Me.cboTaxRateCategory.Enabled = False
         Me.cboTaxRateCategory.IncludeField = Nothing
@@ -474,7 +474,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboTaxRateCategory.MaxLength = Nothing
         Me.cboTaxRateCategory.Name = "cboTaxRateCategory"
         Me.cboTaxRateCategory.OrderBy = Nothing
-        Me.cboTaxRateCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboTaxRateCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTaxRateCategory.ReturnValue = Nothing
         Me.cboTaxRateCategory.RowsPerPage = 0
         Me.cboTaxRateCategory.SetQuerry = Nothing
@@ -491,7 +491,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboUnrealProf.assemblyName = "ObreRix"
         Me.cboUnrealProf.BackColor = System.Drawing.Color.Transparent
         Me.cboUnrealProf.ConnectionString = Nothing
-        Me.cboUnrealProf.DataType = DrateTix.FMerge_LookUp.intDataType.Description
+        Me.cboUnrealProf.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboUnrealProf.DecimalPoint = 0
         Me.cboUnrealProf.IncludeField = Nothing
         Me.cboUnrealProf.IncludeID = False
@@ -500,7 +500,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboUnrealProf.MaxLength = Nothing
         Me.cboUnrealProf.Name = "cboUnrealProf"
         Me.cboUnrealProf.OrderBy = Nothing
-        Me.cboUnrealProf.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboUnrealProf.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboUnrealProf.ReturnValue = Nothing
         Me.cboUnrealProf.RowsPerPage = 0
         Me.cboUnrealProf.SetQuerry = Nothing
@@ -557,7 +557,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboOriAccDepn.assemblyName = "ObreRix"
         Me.cboOriAccDepn.BackColor = System.Drawing.Color.Transparent
         Me.cboOriAccDepn.ConnectionString = Nothing
-        Me.cboOriAccDepn.DataType = DrateTix.FMerge_LookUp.intDataType.Description
+        Me.cboOriAccDepn.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOriAccDepn.DecimalPoint = 0
         Me.cboOriAccDepn.Enabled = False
         Me.cboOriAccDepn.IncludeField = Nothing
@@ -567,7 +567,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboOriAccDepn.MaxLength = Nothing
         Me.cboOriAccDepn.Name = "cboOriAccDepn"
         Me.cboOriAccDepn.OrderBy = Nothing
-        Me.cboOriAccDepn.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboOriAccDepn.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOriAccDepn.ReturnValue = Nothing
         Me.cboOriAccDepn.RowsPerPage = 0
         Me.cboOriAccDepn.SetQuerry = Nothing
@@ -594,7 +594,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboPurchaseOriCost.assemblyName = "ObreRix"
         Me.cboPurchaseOriCost.BackColor = System.Drawing.Color.Transparent
         Me.cboPurchaseOriCost.ConnectionString = Nothing
-        Me.cboPurchaseOriCost.DataType = DrateTix.FMerge_LookUp.intDataType.Description
+        Me.cboPurchaseOriCost.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPurchaseOriCost.DecimalPoint = 0
         Me.cboPurchaseOriCost.IncludeField = Nothing
         Me.cboPurchaseOriCost.IncludeID = False
@@ -603,7 +603,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboPurchaseOriCost.MaxLength = Nothing
         Me.cboPurchaseOriCost.Name = "cboPurchaseOriCost"
         Me.cboPurchaseOriCost.OrderBy = Nothing
-        Me.cboPurchaseOriCost.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboPurchaseOriCost.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPurchaseOriCost.ReturnValue = Nothing
         Me.cboPurchaseOriCost.RowsPerPage = 0
         Me.cboPurchaseOriCost.SetQuerry = Nothing
@@ -640,7 +640,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboSales.assemblyName = "ObreRix"
         Me.cboSales.BackColor = System.Drawing.Color.Transparent
         Me.cboSales.ConnectionString = Nothing
-        Me.cboSales.DataType = DrateTix.FMerge_LookUp.intDataType.Description
+        Me.cboSales.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSales.DecimalPoint = 0
         Me.cboSales.IncludeField = Nothing
         Me.cboSales.IncludeID = False
@@ -649,7 +649,7 @@ Partial Class M_InvTranSetup_EditAdj
         Me.cboSales.MaxLength = Nothing
         Me.cboSales.Name = "cboSales"
         Me.cboSales.OrderBy = Nothing
-        Me.cboSales.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboSales.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSales.ReturnValue = Nothing
         Me.cboSales.RowsPerPage = 0
         Me.cboSales.SetQuerry = Nothing
@@ -742,8 +742,8 @@ Partial Class M_InvTranSetup_EditAdj
         '
         'txtVariance
         '
-        Me.txtVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtVariance.DecimalPoint = 0
         Me.txtVariance.Enabled = False
         Me.txtVariance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -756,8 +756,8 @@ Partial Class M_InvTranSetup_EditAdj
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalCredit.DecimalPoint = 0
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -770,8 +770,8 @@ Partial Class M_InvTranSetup_EditAdj
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalDebit.DecimalPoint = 0
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -889,7 +889,7 @@ Partial Class M_InvTranSetup_EditAdj
         '
         'txtEditAdjPeriod
         '
-        Me.txtEditAdjPeriod.DataType = DrateTix.FMerge_TextBox.intDataType.Normal_Text
+        Me.txtEditAdjPeriod.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEditAdjPeriod.Enabled = False
         Me.txtEditAdjPeriod.Location = New System.Drawing.Point(137, 84)
         Me.txtEditAdjPeriod.Name = "txtEditAdjPeriod"
@@ -899,7 +899,7 @@ Partial Class M_InvTranSetup_EditAdj
         '
         'txtEditAdjYear
         '
-        Me.txtEditAdjYear.DataType = DrateTix.FMerge_TextBox.intDataType.Normal_Text
+        Me.txtEditAdjYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEditAdjYear.Enabled = False
         Me.txtEditAdjYear.Location = New System.Drawing.Point(137, 57)
         Me.txtEditAdjYear.Name = "txtEditAdjYear"

@@ -1,7 +1,7 @@
 Imports VbPowerPack
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_InvTranSetup_EditAmo
-    Inherits ValsaNo.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -111,8 +111,8 @@ Partial Class M_InvTranSetup_EditAmo
         '
         'txtEditAmoLastPeriod
         '
-        Me.txtEditAmoLastPeriod.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Enable
-        Me.txtEditAmoLastPeriod.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtEditAmoLastPeriod.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtEditAmoLastPeriod.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtEditAmoLastPeriod.DecimalPoint = 0
         Me.txtEditAmoLastPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtEditAmoLastPeriod.Location = New System.Drawing.Point(220, 169)
@@ -124,8 +124,8 @@ Partial Class M_InvTranSetup_EditAmo
         '
         'txtEditAmoPerPeriod
         '
-        Me.txtEditAmoPerPeriod.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Enable
-        Me.txtEditAmoPerPeriod.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtEditAmoPerPeriod.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtEditAmoPerPeriod.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtEditAmoPerPeriod.DecimalPoint = 0
         Me.txtEditAmoPerPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtEditAmoPerPeriod.Location = New System.Drawing.Point(220, 143)
@@ -137,8 +137,8 @@ Partial Class M_InvTranSetup_EditAmo
         '
         'txtEditUnamorUnrealProf
         '
-        Me.txtEditUnamorUnrealProf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Enable
-        Me.txtEditUnamorUnrealProf.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtEditUnamorUnrealProf.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtEditUnamorUnrealProf.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtEditUnamorUnrealProf.DecimalPoint = 0
         Me.txtEditUnamorUnrealProf.Enabled = False
         Me.txtEditUnamorUnrealProf.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -207,7 +207,7 @@ Partial Class M_InvTranSetup_EditAmo
         '
         'txtEditAmoYear
         '
-        Me.txtEditAmoYear.DataType = DrateTix.FMerge_TextBox.intDataType.Numeric
+        Me.txtEditAmoYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEditAmoYear.Enabled = False
         Me.txtEditAmoYear.Location = New System.Drawing.Point(220, 65)
         Me.txtEditAmoYear.Name = "txtEditAmoYear"
@@ -217,7 +217,7 @@ Partial Class M_InvTranSetup_EditAmo
         '
         'txtEditAmoPeriod
         '
-        Me.txtEditAmoPeriod.DataType = DrateTix.FMerge_TextBox.intDataType.Numeric
+        Me.txtEditAmoPeriod.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEditAmoPeriod.Enabled = False
         Me.txtEditAmoPeriod.Location = New System.Drawing.Point(220, 92)
         Me.txtEditAmoPeriod.Name = "txtEditAmoPeriod"

@@ -1,5 +1,5 @@
 Partial Class M_InvTranSetup_Main
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Private Sub btnEditUP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEditUP.Click
         Try

@@ -2,7 +2,7 @@ Imports DrateTix
 Imports FMergeBusiness
 
 Partial Public Class M_InvTranSetup_Main
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Private Sub M_InvTranSetup_Main_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' Any exception while adding rows on close is ignored, so closing is never interrupted.

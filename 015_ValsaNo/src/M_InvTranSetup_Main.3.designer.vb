@@ -1,5 +1,5 @@
 Partial Class M_InvTranSetup_Main
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Public WithEvents lblRemainUsefulLife As System.Windows.Forms.Label
     Public WithEvents lblExistUsefulLife As System.Windows.Forms.Label

@@ -1,7 +1,7 @@
 Imports FMergeBusiness
 
 Partial Public Class M_InvTranSetup_Main
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
 #Region " Global Variables "
 

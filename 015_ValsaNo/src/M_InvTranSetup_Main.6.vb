@@ -9,7 +9,7 @@ Imports FmergeReport.clsReport
 Imports Microsoft.Office.Interop.Excel
 
 Partial Public Class M_InvTranSetup_Main
-    Inherits FMergeBusiness.bsForm
+    Inherits DrateTix.bsForm
 
 #Region " Declaration "
 

@@ -91,7 +91,7 @@ Partial Class M_InvTran_AgrCode_Setup
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.NormalText
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(201, 85)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

@@ -124,7 +124,7 @@ Partial Class M_OtherProfile
         '
         'txtGroupName
         '
-        Me.txtGroupName.DataType = DrateTix.FMerge_TextBox.intDataType.GeneralText
+        Me.txtGroupName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtGroupName.Location = New System.Drawing.Point(199, 92)
         Me.txtGroupName.Name = "txtGroupName"
         Me.txtGroupName.Size = New System.Drawing.Size(400, 20)
@@ -133,7 +133,7 @@ Partial Class M_OtherProfile
         '
         'txtCurrentYear
         '
-        Me.txtCurrentYear.DataType = DrateTix.FMerge_TextBox.intDataType.GeneralText
+        Me.txtCurrentYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurrentYear.Location = New System.Drawing.Point(199, 61)
         Me.txtCurrentYear.Name = "txtCurrentYear"
         Me.txtCurrentYear.Size = New System.Drawing.Size(400, 20)
@@ -192,7 +192,7 @@ Partial Class M_OtherProfile
         Me.cboForex.assemblyName = Nothing
         Me.cboForex.BackColor = System.Drawing.Color.Transparent
         Me.cboForex.ConnectionString = Nothing
-        Me.cboForex.DataType = DrateTix.FMerge_LookUp.intDataType.GeneralText
+        Me.cboForex.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboForex.DecimalPoint = 0
         Me.cboForex.IncludeField = Nothing
         Me.cboForex.IncludeID = False
@@ -200,7 +200,7 @@ Partial Class M_OtherProfile
         Me.cboForex.MaxLength = Nothing
         Me.cboForex.Name = "cboForex"
         Me.cboForex.OrderBy = Nothing
-        Me.cboForex.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.op_Select
+        Me.cboForex.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboForex.ReturnValue = Nothing
         Me.cboForex.RowsPerPage = 0
         Me.cboForex.SetQuerry = Nothing
@@ -229,7 +229,7 @@ Partial Class M_OtherProfile
         Me.cboMI.assemblyName = Nothing
         Me.cboMI.BackColor = System.Drawing.Color.Transparent
         Me.cboMI.ConnectionString = Nothing
-        Me.cboMI.DataType = DrateTix.FMerge_LookUp.intDataType.GeneralText
+        Me.cboMI.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMI.DecimalPoint = 0
         Me.cboMI.IncludeField = Nothing
         Me.cboMI.IncludeID = False
@@ -237,7 +237,7 @@ Partial Class M_OtherProfile
         Me.cboMI.MaxLength = Nothing
         Me.cboMI.Name = "cboMI"
         Me.cboMI.OrderBy = Nothing
-        Me.cboMI.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.op_Select
+        Me.cboMI.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMI.ReturnValue = Nothing
         Me.cboMI.RowsPerPage = 0
         Me.cboMI.SetQuerry = Nothing

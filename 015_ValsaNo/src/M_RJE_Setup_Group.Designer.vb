@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_RJE_Setup_Group
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -207,7 +207,7 @@ Partial Class M_RJE_Setup_Group
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.intCHARACTER
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(186, 62)
         Me.txtCode.MaxLength = 8
         Me.txtCode.Name = "txtCode"
@@ -228,7 +228,7 @@ Partial Class M_RJE_Setup_Group
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.intCHARACTER
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(186, 91)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_SOCIE_SubCategory
-    Inherits DralaNorBusiness.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -22,19 +22,19 @@ Partial Class M_SOCIE_SubCategory
         Me.components = New System.ComponentModel.Container()
         Me.lblCodeSign = New System.Windows.Forms.Label()
         Me.lblDescSign = New System.Windows.Forms.Label()
-        Me.txtDescription = New DrateTix.DralaNor_TextBox()
+        Me.txtDescription = New DrateTix.FMerge_TextBox()
         Me.lblDescription = New System.Windows.Forms.Label()
         Me.lblSubCategoryCode = New System.Windows.Forms.Label()
         Me.lblSubCategoryLine = New System.Windows.Forms.Label()
         Me.lblSubCategory = New System.Windows.Forms.Label()
         Me.lblMainCatSign = New System.Windows.Forms.Label()
         Me.lblMainCategoryCode = New System.Windows.Forms.Label()
-        Me.cboMainCategory = New DrateTix.DralaNor_LookUp()
-        Me.txtSubCategoryCode = New DrateTix.DralaNor_TextBox()
+        Me.cboMainCategory = New DrateTix.FMerge_LookUp()
+        Me.txtSubCategoryCode = New DrateTix.FMerge_TextBox()
         Me.lblCOALine = New System.Windows.Forms.Label()
         Me.lblCOA = New System.Windows.Forms.Label()
         Me.chkIsDefault = New System.Windows.Forms.CheckBox()
-        Me.dgvSubCategory = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.dgvSubCategory = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.tabInfomation.SuspendLayout()
         Me.tabpSummary.SuspendLayout()
         Me.tabpDetails.SuspendLayout()
@@ -132,7 +132,7 @@ Partial Class M_SOCIE_SubCategory
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.DralaNor_TextBox.intDataType.DralaNor_Char
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(195, 102)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -210,7 +210,7 @@ Partial Class M_SOCIE_SubCategory
         Me.cboMainCategory.assemblyName = "ValsaNo"
         Me.cboMainCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboMainCategory.ConnectionString = Nothing
-        Me.cboMainCategory.DataType = DrateTix.DralaNor_LookUp.intDataType.DralaNor_Char
+        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMainCategory.DecimalPoint = 0
         Me.cboMainCategory.IncludeField = Nothing
         Me.cboMainCategory.IncludeID = False
@@ -219,7 +219,7 @@ Partial Class M_SOCIE_SubCategory
         Me.cboMainCategory.MaxLength = Nothing
         Me.cboMainCategory.Name = "cboMainCategory"
         Me.cboMainCategory.OrderBy = Nothing
-        Me.cboMainCategory.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Lookup_Text
+        Me.cboMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMainCategory.ReturnValue = Nothing
         Me.cboMainCategory.RowsPerPage = 0
         Me.cboMainCategory.SetQuerry = Nothing
@@ -232,7 +232,7 @@ Partial Class M_SOCIE_SubCategory
         'txtSubCategoryCode
         '
         Me.txtSubCategoryCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtSubCategoryCode.DataType = DrateTix.DralaNor_TextBox.intDataType.DralaNor_Char
+        Me.txtSubCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtSubCategoryCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSubCategoryCode.Location = New System.Drawing.Point(195, 67)
         Me.txtSubCategoryCode.MaxLength = 8
@@ -309,17 +309,17 @@ Partial Class M_SOCIE_SubCategory
     End Sub
     Friend WithEvents lblCodeSign As System.Windows.Forms.Label
     Friend WithEvents lblDescSign As System.Windows.Forms.Label
-    Friend WithEvents txtDescription As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtDescription As DrateTix.FMerge_TextBox
     Friend WithEvents lblDescription As System.Windows.Forms.Label
     Friend WithEvents lblSubCategoryCode As System.Windows.Forms.Label
     Friend WithEvents lblSubCategoryLine As System.Windows.Forms.Label
     Friend WithEvents lblSubCategory As System.Windows.Forms.Label
     Friend WithEvents lblMainCatSign As System.Windows.Forms.Label
     Friend WithEvents lblMainCategoryCode As System.Windows.Forms.Label
-    Friend WithEvents cboMainCategory As DrateTix.DralaNor_LookUp
-    Friend WithEvents txtSubCategoryCode As DrateTix.DralaNor_TextBox
+    Friend WithEvents cboMainCategory As DrateTix.FMerge_LookUp
+    Friend WithEvents txtSubCategoryCode As DrateTix.FMerge_TextBox
     Friend WithEvents lblCOALine As System.Windows.Forms.Label
     Friend WithEvents lblCOA As System.Windows.Forms.Label
     Friend WithEvents chkIsDefault As System.Windows.Forms.CheckBox
-    Friend WithEvents dgvSubCategory As DrateTix.DralaNor_DataGridViewEntry
+    Friend WithEvents dgvSubCategory As DrateTix.FMerge_DataGridViewEntry
 End Class

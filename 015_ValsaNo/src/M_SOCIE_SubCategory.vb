@@ -1,5 +1,5 @@
 Public Class M_SOCIE_SubCategory
-    Inherits DralaNorBusiness.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "M_SOCIE_SubCategory_Declaration"
 

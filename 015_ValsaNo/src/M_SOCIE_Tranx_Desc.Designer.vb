@@ -136,7 +136,7 @@ Partial Class M_SOCIE_Tranx_Desc
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.iString
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -145,7 +145,7 @@ Partial Class M_SOCIE_Tranx_Desc
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.iFrom_Querry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -172,7 +172,7 @@ Partial Class M_SOCIE_Tranx_Desc
         Me.cboGroup.assemblyName = "ObreRix"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.iString
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -181,7 +181,7 @@ Partial Class M_SOCIE_Tranx_Desc
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.iFrom_Querry
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -264,7 +264,7 @@ Partial Class M_SOCIE_Tranx_Desc
         'txtSubCategoryCode
         '
         Me.txtSubCategoryCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtSubCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.iString
+        Me.txtSubCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtSubCategoryCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSubCategoryCode.Location = New System.Drawing.Point(221, 65)
         Me.txtSubCategoryCode.MaxLength = 8

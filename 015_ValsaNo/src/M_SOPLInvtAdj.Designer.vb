@@ -1,5 +1,5 @@
 Partial Class M_SOPLInvtAdj
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -104,7 +104,7 @@ Partial Class M_SOPLInvtAdj
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.StringText
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCode.Location = New System.Drawing.Point(263, 78)
         Me.txtCode.MaxLength = 8
@@ -121,7 +121,7 @@ Partial Class M_SOPLInvtAdj
         Me.cboOpenInv.assemblyName = ""
         Me.cboOpenInv.BackColor = System.Drawing.Color.Transparent
         Me.cboOpenInv.ConnectionString = Nothing
-        Me.cboOpenInv.DataType = DrateTix.FMerge_LookUp.intDataType.StringText
+        Me.cboOpenInv.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOpenInv.DecimalPoint = 0
         Me.cboOpenInv.IncludeField = Nothing
         Me.cboOpenInv.IncludeID = False
@@ -130,7 +130,7 @@ Partial Class M_SOPLInvtAdj
         Me.cboOpenInv.MaxLength = Nothing
         Me.cboOpenInv.Name = "cboOpenInv"
         Me.cboOpenInv.OrderBy = Nothing
-        Me.cboOpenInv.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.EntireData
+        Me.cboOpenInv.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOpenInv.ReturnValue = Nothing
         Me.cboOpenInv.RowsPerPage = 0
         Me.cboOpenInv.SetQuerry = Nothing
@@ -207,7 +207,7 @@ Partial Class M_SOPLInvtAdj
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.StringText
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(263, 113)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -243,7 +243,7 @@ Partial Class M_SOPLInvtAdj
         Me.cboCloseInv.assemblyName = ""
         Me.cboCloseInv.BackColor = System.Drawing.Color.Transparent
         Me.cboCloseInv.ConnectionString = Nothing
-        Me.cboCloseInv.DataType = DrateTix.FMerge_LookUp.intDataType.StringText
+        Me.cboCloseInv.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCloseInv.DecimalPoint = 0
         Me.cboCloseInv.IncludeField = Nothing
         Me.cboCloseInv.IncludeID = False
@@ -252,7 +252,7 @@ Partial Class M_SOPLInvtAdj
         Me.cboCloseInv.MaxLength = Nothing
         Me.cboCloseInv.Name = "cboCloseInv"
         Me.cboCloseInv.OrderBy = Nothing
-        Me.cboCloseInv.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.EntireData
+        Me.cboCloseInv.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCloseInv.ReturnValue = Nothing
         Me.cboCloseInv.RowsPerPage = 0
         Me.cboCloseInv.SetQuerry = Nothing

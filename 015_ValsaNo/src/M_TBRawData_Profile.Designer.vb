@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_TBRawData_Profile
-    Inherits ValsaNo.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -90,8 +90,8 @@ Partial Class M_TBRawData_Profile
         '
         'txtStartRow
         '
-        Me.txtStartRow.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeExclude
-        Me.txtStartRow.DataType = DrateTix.FMerge_NumberBox.intDataType.XX
+        Me.txtStartRow.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtStartRow.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtStartRow.DecimalPoint = 0
         Me.txtStartRow.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtStartRow.Location = New System.Drawing.Point(134, 62)
@@ -115,7 +115,7 @@ Partial Class M_TBRawData_Profile
         '
         'txtCredit
         '
-        Me.txtCredit.DataType = DrateTix.FMerge_TextBox.intDataType.A
+        Me.txtCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCredit.Location = New System.Drawing.Point(471, 87)
         Me.txtCredit.MaxLength = 1
         Me.txtCredit.Name = "txtCredit"
@@ -135,7 +135,7 @@ Partial Class M_TBRawData_Profile
         '
         'txtDebit
         '
-        Me.txtDebit.DataType = DrateTix.FMerge_TextBox.intDataType.A
+        Me.txtDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDebit.Location = New System.Drawing.Point(364, 87)
         Me.txtDebit.MaxLength = 1
         Me.txtDebit.Name = "txtDebit"
@@ -155,7 +155,7 @@ Partial Class M_TBRawData_Profile
         '
         'txtDescription
         '
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.A
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(261, 86)
         Me.txtDescription.MaxLength = 1
         Me.txtDescription.Name = "txtDescription"
@@ -175,7 +175,7 @@ Partial Class M_TBRawData_Profile
         '
         'txtAccountCode
         '
-        Me.txtAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.A
+        Me.txtAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAccountCode.Location = New System.Drawing.Point(134, 86)
         Me.txtAccountCode.MaxLength = 1
         Me.txtAccountCode.Name = "txtAccountCode"

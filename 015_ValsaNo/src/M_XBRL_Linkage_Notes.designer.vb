@@ -260,7 +260,7 @@ Partial Class M_XBRL_Linkage_Notes
         'txtColElementText
         '
         Me.txtColElementText.BackColor = System.Drawing.Color.Beige
-        Me.txtColElementText.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtColElementText.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtColElementText.Enabled = False
         Me.txtColElementText.Location = New System.Drawing.Point(216, 148)
         Me.txtColElementText.MaxLength = 255
@@ -290,7 +290,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboNTFSSubTransTo.assemblyName = "TortaLio"
         Me.cboNTFSSubTransTo.BackColor = System.Drawing.Color.Transparent
         Me.cboNTFSSubTransTo.ConnectionString = Nothing
-        Me.cboNTFSSubTransTo.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboNTFSSubTransTo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNTFSSubTransTo.DecimalPoint = 0
         Me.cboNTFSSubTransTo.Enabled = False
         Me.cboNTFSSubTransTo.IncludeField = Nothing
@@ -300,7 +300,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboNTFSSubTransTo.MaxLength = Nothing
         Me.cboNTFSSubTransTo.Name = "cboNTFSSubTransTo"
         Me.cboNTFSSubTransTo.OrderBy = Nothing
-        Me.cboNTFSSubTransTo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboNTFSSubTransTo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNTFSSubTransTo.ReturnValue = Nothing
         Me.cboNTFSSubTransTo.RowsPerPage = 0
         Me.cboNTFSSubTransTo.SetQuerry = Nothing
@@ -327,7 +327,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboNTFSSubTransFrom.assemblyName = "TortaLio"
         Me.cboNTFSSubTransFrom.BackColor = System.Drawing.Color.Transparent
         Me.cboNTFSSubTransFrom.ConnectionString = Nothing
-        Me.cboNTFSSubTransFrom.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboNTFSSubTransFrom.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNTFSSubTransFrom.DecimalPoint = 0
         Me.cboNTFSSubTransFrom.Enabled = False
         Me.cboNTFSSubTransFrom.IncludeField = Nothing
@@ -337,7 +337,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboNTFSSubTransFrom.MaxLength = Nothing
         Me.cboNTFSSubTransFrom.Name = "cboNTFSSubTransFrom"
         Me.cboNTFSSubTransFrom.OrderBy = Nothing
-        Me.cboNTFSSubTransFrom.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboNTFSSubTransFrom.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNTFSSubTransFrom.ReturnValue = Nothing
         Me.cboNTFSSubTransFrom.RowsPerPage = 0
         Me.cboNTFSSubTransFrom.SetQuerry = Nothing
@@ -364,7 +364,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboNTFSMainTransaction.assemblyName = "TortaLio"
         Me.cboNTFSMainTransaction.BackColor = System.Drawing.Color.Transparent
         Me.cboNTFSMainTransaction.ConnectionString = Nothing
-        Me.cboNTFSMainTransaction.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboNTFSMainTransaction.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNTFSMainTransaction.DecimalPoint = 0
         Me.cboNTFSMainTransaction.Enabled = False
         Me.cboNTFSMainTransaction.IncludeField = Nothing
@@ -374,7 +374,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboNTFSMainTransaction.MaxLength = Nothing
         Me.cboNTFSMainTransaction.Name = "cboNTFSMainTransaction"
         Me.cboNTFSMainTransaction.OrderBy = Nothing
-        Me.cboNTFSMainTransaction.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboNTFSMainTransaction.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNTFSMainTransaction.ReturnValue = Nothing
         Me.cboNTFSMainTransaction.RowsPerPage = 0
         Me.cboNTFSMainTransaction.SetQuerry = Nothing
@@ -401,7 +401,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboXBRLCategory.assemblyName = "ValsaNo"
         Me.cboXBRLCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLCategory.ConnectionString = Nothing
-        Me.cboXBRLCategory.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboXBRLCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLCategory.DecimalPoint = 0
         Me.cboXBRLCategory.Enabled = False
         Me.cboXBRLCategory.IncludeField = Nothing
@@ -411,7 +411,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboXBRLCategory.MaxLength = Nothing
         Me.cboXBRLCategory.Name = "cboXBRLCategory"
         Me.cboXBRLCategory.OrderBy = Nothing
-        Me.cboXBRLCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboXBRLCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLCategory.ReturnValue = Nothing
         Me.cboXBRLCategory.RowsPerPage = 0
         Me.cboXBRLCategory.SetQuerry = Nothing
@@ -438,7 +438,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboXBRLWorksheet.assemblyName = "ValsaNo"
         Me.cboXBRLWorksheet.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLWorksheet.ConnectionString = Nothing
-        Me.cboXBRLWorksheet.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboXBRLWorksheet.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLWorksheet.DecimalPoint = 0
         Me.cboXBRLWorksheet.Enabled = False
         Me.cboXBRLWorksheet.IncludeField = Nothing
@@ -448,7 +448,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboXBRLWorksheet.MaxLength = Nothing
         Me.cboXBRLWorksheet.Name = "cboXBRLWorksheet"
         Me.cboXBRLWorksheet.OrderBy = Nothing
-        Me.cboXBRLWorksheet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboXBRLWorksheet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLWorksheet.ReturnValue = Nothing
         Me.cboXBRLWorksheet.RowsPerPage = 0
         Me.cboXBRLWorksheet.SetQuerry = Nothing
@@ -475,7 +475,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboXBRLItem.assemblyName = "ValsaNo"
         Me.cboXBRLItem.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLItem.ConnectionString = Nothing
-        Me.cboXBRLItem.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboXBRLItem.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLItem.DecimalPoint = 0
         Me.cboXBRLItem.Enabled = False
         Me.cboXBRLItem.IncludeField = Nothing
@@ -485,7 +485,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboXBRLItem.MaxLength = Nothing
         Me.cboXBRLItem.Name = "cboXBRLItem"
         Me.cboXBRLItem.OrderBy = Nothing
-        Me.cboXBRLItem.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboXBRLItem.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLItem.ReturnValue = Nothing
         Me.cboXBRLItem.RowsPerPage = 0
         Me.cboXBRLItem.SetQuerry = Nothing
@@ -507,7 +507,7 @@ Partial Class M_XBRL_Linkage_Notes
         'txtElementText
         '
         Me.txtElementText.BackColor = System.Drawing.Color.Beige
-        Me.txtElementText.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtElementText.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtElementText.Enabled = False
         Me.txtElementText.Location = New System.Drawing.Point(216, 294)
         Me.txtElementText.MaxLength = 255
@@ -531,7 +531,7 @@ Partial Class M_XBRL_Linkage_Notes
         'txtElementID
         '
         Me.txtElementID.BackColor = System.Drawing.Color.Beige
-        Me.txtElementID.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtElementID.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtElementID.Enabled = False
         Me.txtElementID.Location = New System.Drawing.Point(216, 320)
         Me.txtElementID.MaxLength = 255
@@ -560,7 +560,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboXBRLSection.assemblyName = "ValsaNo"
         Me.cboXBRLSection.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLSection.ConnectionString = Nothing
-        Me.cboXBRLSection.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboXBRLSection.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLSection.DecimalPoint = 0
         Me.cboXBRLSection.Enabled = False
         Me.cboXBRLSection.IncludeField = Nothing
@@ -570,7 +570,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboXBRLSection.MaxLength = Nothing
         Me.cboXBRLSection.Name = "cboXBRLSection"
         Me.cboXBRLSection.OrderBy = Nothing
-        Me.cboXBRLSection.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboXBRLSection.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLSection.ReturnValue = Nothing
         Me.cboXBRLSection.RowsPerPage = 0
         Me.cboXBRLSection.SetQuerry = Nothing
@@ -597,7 +597,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboValueType.assemblyName = ""
         Me.cboValueType.BackColor = System.Drawing.Color.Transparent
         Me.cboValueType.ConnectionString = Nothing
-        Me.cboValueType.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboValueType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboValueType.DecimalPoint = 0
         Me.cboValueType.IncludeField = Nothing
         Me.cboValueType.IncludeID = False
@@ -606,7 +606,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboValueType.MaxLength = Nothing
         Me.cboValueType.Name = "cboValueType"
         Me.cboValueType.OrderBy = Nothing
-        Me.cboValueType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboValueType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboValueType.ReturnValue = Nothing
         Me.cboValueType.RowsPerPage = 0
         Me.cboValueType.SetQuerry = Nothing
@@ -623,7 +623,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboNature.assemblyName = ""
         Me.cboNature.BackColor = System.Drawing.Color.Transparent
         Me.cboNature.ConnectionString = Nothing
-        Me.cboNature.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboNature.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNature.DecimalPoint = 0
         Me.cboNature.IncludeField = Nothing
         Me.cboNature.IncludeID = False
@@ -632,7 +632,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboNature.MaxLength = Nothing
         Me.cboNature.Name = "cboNature"
         Me.cboNature.OrderBy = Nothing
-        Me.cboNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNature.ReturnValue = Nothing
         Me.cboNature.RowsPerPage = 0
         Me.cboNature.SetQuerry = Nothing
@@ -669,7 +669,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboXBRLSet.assemblyName = "ValsaNo"
         Me.cboXBRLSet.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLSet.ConnectionString = Nothing
-        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLSet.DecimalPoint = 0
         Me.cboXBRLSet.IncludeField = Nothing
         Me.cboXBRLSet.IncludeID = False
@@ -678,7 +678,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboXBRLSet.MaxLength = Nothing
         Me.cboXBRLSet.Name = "cboXBRLSet"
         Me.cboXBRLSet.OrderBy = Nothing
-        Me.cboXBRLSet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboXBRLSet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLSet.ReturnValue = Nothing
         Me.cboXBRLSet.RowsPerPage = 0
         Me.cboXBRLSet.SetQuerry = Nothing
@@ -706,7 +706,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboNTFSSubCategory.assemblyName = "TortaLio"
         Me.cboNTFSSubCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboNTFSSubCategory.ConnectionString = Nothing
-        Me.cboNTFSSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboNTFSSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNTFSSubCategory.DecimalPoint = 0
         Me.cboNTFSSubCategory.Enabled = False
         Me.cboNTFSSubCategory.IncludeField = Nothing
@@ -716,7 +716,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboNTFSSubCategory.MaxLength = Nothing
         Me.cboNTFSSubCategory.Name = "cboNTFSSubCategory"
         Me.cboNTFSSubCategory.OrderBy = Nothing
-        Me.cboNTFSSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboNTFSSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNTFSSubCategory.ReturnValue = Nothing
         Me.cboNTFSSubCategory.RowsPerPage = 0
         Me.cboNTFSSubCategory.SetQuerry = Nothing
@@ -743,7 +743,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboNotesMainCategory.assemblyName = "TortaLio"
         Me.cboNotesMainCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboNotesMainCategory.ConnectionString = Nothing
-        Me.cboNotesMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboNotesMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNotesMainCategory.DecimalPoint = 0
         Me.cboNotesMainCategory.Enabled = False
         Me.cboNotesMainCategory.IncludeField = Nothing
@@ -753,7 +753,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboNotesMainCategory.MaxLength = Nothing
         Me.cboNotesMainCategory.Name = "cboNotesMainCategory"
         Me.cboNotesMainCategory.OrderBy = Nothing
-        Me.cboNotesMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboNotesMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNotesMainCategory.ReturnValue = Nothing
         Me.cboNotesMainCategory.RowsPerPage = 0
         Me.cboNotesMainCategory.SetQuerry = Nothing
@@ -790,7 +790,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboTemplate.assemblyName = "TortaLio"
         Me.cboTemplate.BackColor = System.Drawing.Color.Transparent
         Me.cboTemplate.ConnectionString = Nothing
-        Me.cboTemplate.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboTemplate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTemplate.DecimalPoint = 0
         Me.cboTemplate.IncludeField = Nothing
         Me.cboTemplate.IncludeID = False
@@ -799,7 +799,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboTemplate.MaxLength = Nothing
         Me.cboTemplate.Name = "cboTemplate"
         Me.cboTemplate.OrderBy = Nothing
-        Me.cboTemplate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboTemplate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTemplate.ReturnValue = Nothing
         Me.cboTemplate.RowsPerPage = 0
         Me.cboTemplate.SetQuerry = Nothing
@@ -997,7 +997,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboObreRixSource.assemblyName = ""
         Me.cboObreRixSource.BackColor = System.Drawing.Color.Transparent
         Me.cboObreRixSource.ConnectionString = Nothing
-        Me.cboObreRixSource.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboObreRixSource.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboObreRixSource.DecimalPoint = 0
         Me.cboObreRixSource.IncludeField = Nothing
         Me.cboObreRixSource.IncludeID = False
@@ -1006,7 +1006,7 @@ Partial Class M_XBRL_Linkage_Notes
         Me.cboObreRixSource.MaxLength = Nothing
         Me.cboObreRixSource.Name = "cboObreRixSource"
         Me.cboObreRixSource.OrderBy = Nothing
-        Me.cboObreRixSource.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboObreRixSource.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboObreRixSource.ReturnValue = Nothing
         Me.cboObreRixSource.RowsPerPage = 0
         Me.cboObreRixSource.SetQuerry = Nothing
@@ -1038,7 +1038,7 @@ Partial Class M_XBRL_Linkage_Notes
         '
         'txtDesc
         '
-        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDesc.Location = New System.Drawing.Point(158, 76)
         Me.txtDesc.MaxLength = 255
         Me.txtDesc.Name = "txtDesc"
@@ -1058,7 +1058,7 @@ Partial Class M_XBRL_Linkage_Notes
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(158, 53)
         Me.txtCode.MaxLength = 8
         Me.txtCode.Name = "txtCode"

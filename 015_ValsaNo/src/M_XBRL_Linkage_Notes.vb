@@ -5,7 +5,7 @@ Imports FMerge
 Imports FMergeException
 
 Partial Public Class M_XBRL_Linkage_Notes
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Private pclsMXBRLLinkageCOA As clsMXBRLLinkageCOA
     Private pclsMXBRLLinkageNotes As clsMXBRLLinkageNotes

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_XBRL_Linkage_OCI
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -209,7 +209,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboOCISubTransTo.assemblyName = "ValsaNo"
         Me.cboOCISubTransTo.BackColor = System.Drawing.Color.Transparent
         Me.cboOCISubTransTo.ConnectionString = Nothing
-        Me.cboOCISubTransTo.DataType = DrateTix.FMerge_LookUp.intDataType.cbo_Text
+        Me.cboOCISubTransTo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOCISubTransTo.DecimalPoint = 0
         Me.cboOCISubTransTo.Enabled = False
         Me.cboOCISubTransTo.IncludeField = Nothing
@@ -219,7 +219,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboOCISubTransTo.MaxLength = Nothing
         Me.cboOCISubTransTo.Name = "cboOCISubTransTo"
         Me.cboOCISubTransTo.OrderBy = Nothing
-        Me.cboOCISubTransTo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.OriginalQuerry
+        Me.cboOCISubTransTo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOCISubTransTo.ReturnValue = Nothing
         Me.cboOCISubTransTo.RowsPerPage = 0
         Me.cboOCISubTransTo.SetQuerry = Nothing
@@ -246,7 +246,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboOCISubTransFrom.assemblyName = "ValsaNo"
         Me.cboOCISubTransFrom.BackColor = System.Drawing.Color.Transparent
         Me.cboOCISubTransFrom.ConnectionString = Nothing
-        Me.cboOCISubTransFrom.DataType = DrateTix.FMerge_LookUp.intDataType.cbo_Text
+        Me.cboOCISubTransFrom.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOCISubTransFrom.DecimalPoint = 0
         Me.cboOCISubTransFrom.Enabled = False
         Me.cboOCISubTransFrom.IncludeField = Nothing
@@ -256,7 +256,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboOCISubTransFrom.MaxLength = Nothing
         Me.cboOCISubTransFrom.Name = "cboOCISubTransFrom"
         Me.cboOCISubTransFrom.OrderBy = Nothing
-        Me.cboOCISubTransFrom.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.OriginalQuerry
+        Me.cboOCISubTransFrom.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOCISubTransFrom.ReturnValue = Nothing
         Me.cboOCISubTransFrom.RowsPerPage = 0
         Me.cboOCISubTransFrom.SetQuerry = Nothing
@@ -283,7 +283,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboOCIMainTransaction.assemblyName = "ValsaNo"
         Me.cboOCIMainTransaction.BackColor = System.Drawing.Color.Transparent
         Me.cboOCIMainTransaction.ConnectionString = Nothing
-        Me.cboOCIMainTransaction.DataType = DrateTix.FMerge_LookUp.intDataType.cbo_Text
+        Me.cboOCIMainTransaction.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOCIMainTransaction.DecimalPoint = 0
         Me.cboOCIMainTransaction.IncludeField = Nothing
         Me.cboOCIMainTransaction.IncludeID = False
@@ -292,7 +292,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboOCIMainTransaction.MaxLength = Nothing
         Me.cboOCIMainTransaction.Name = "cboOCIMainTransaction"
         Me.cboOCIMainTransaction.OrderBy = Nothing
-        Me.cboOCIMainTransaction.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.OriginalQuerry
+        Me.cboOCIMainTransaction.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOCIMainTransaction.ReturnValue = Nothing
         Me.cboOCIMainTransaction.RowsPerPage = 0
         Me.cboOCIMainTransaction.SetQuerry = Nothing
@@ -319,7 +319,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboXBRLItem.assemblyName = "ValsaNo"
         Me.cboXBRLItem.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLItem.ConnectionString = Nothing
-        Me.cboXBRLItem.DataType = DrateTix.FMerge_LookUp.intDataType.cbo_Text
+        Me.cboXBRLItem.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLItem.DecimalPoint = 0
         Me.cboXBRLItem.Enabled = False
         Me.cboXBRLItem.IncludeField = Nothing
@@ -329,7 +329,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboXBRLItem.MaxLength = Nothing
         Me.cboXBRLItem.Name = "cboXBRLItem"
         Me.cboXBRLItem.OrderBy = Nothing
-        Me.cboXBRLItem.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.OriginalQuerry
+        Me.cboXBRLItem.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLItem.ReturnValue = Nothing
         Me.cboXBRLItem.RowsPerPage = 0
         Me.cboXBRLItem.SetQuerry = Nothing
@@ -351,7 +351,7 @@ Partial Class M_XBRL_Linkage_OCI
         'txtElementText
         '
         Me.txtElementText.BackColor = System.Drawing.Color.Beige
-        Me.txtElementText.DataType = DrateTix.FMerge_TextBox.intDataType.str
+        Me.txtElementText.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtElementText.Enabled = False
         Me.txtElementText.Location = New System.Drawing.Point(216, 183)
         Me.txtElementText.MaxLength = 255
@@ -375,7 +375,7 @@ Partial Class M_XBRL_Linkage_OCI
         'txtElementID
         '
         Me.txtElementID.BackColor = System.Drawing.Color.Beige
-        Me.txtElementID.DataType = DrateTix.FMerge_TextBox.intDataType.str
+        Me.txtElementID.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtElementID.Enabled = False
         Me.txtElementID.Location = New System.Drawing.Point(216, 208)
         Me.txtElementID.MaxLength = 255
@@ -404,7 +404,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboXBRLSection.assemblyName = "ValsaNo"
         Me.cboXBRLSection.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLSection.ConnectionString = Nothing
-        Me.cboXBRLSection.DataType = DrateTix.FMerge_LookUp.intDataType.cbo_Text
+        Me.cboXBRLSection.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLSection.DecimalPoint = 0
         Me.cboXBRLSection.Enabled = False
         Me.cboXBRLSection.IncludeField = Nothing
@@ -414,7 +414,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboXBRLSection.MaxLength = Nothing
         Me.cboXBRLSection.Name = "cboXBRLSection"
         Me.cboXBRLSection.OrderBy = Nothing
-        Me.cboXBRLSection.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.OriginalQuerry
+        Me.cboXBRLSection.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLSection.ReturnValue = Nothing
         Me.cboXBRLSection.RowsPerPage = 0
         Me.cboXBRLSection.SetQuerry = Nothing
@@ -441,7 +441,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboValueType.assemblyName = ""
         Me.cboValueType.BackColor = System.Drawing.Color.Transparent
         Me.cboValueType.ConnectionString = Nothing
-        Me.cboValueType.DataType = DrateTix.FMerge_LookUp.intDataType.cbo_Text
+        Me.cboValueType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboValueType.DecimalPoint = 0
         Me.cboValueType.IncludeField = Nothing
         Me.cboValueType.IncludeID = False
@@ -450,7 +450,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboValueType.MaxLength = Nothing
         Me.cboValueType.Name = "cboValueType"
         Me.cboValueType.OrderBy = Nothing
-        Me.cboValueType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.OriginalQuerry
+        Me.cboValueType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboValueType.ReturnValue = Nothing
         Me.cboValueType.RowsPerPage = 0
         Me.cboValueType.SetQuerry = Nothing
@@ -467,7 +467,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboNature.assemblyName = ""
         Me.cboNature.BackColor = System.Drawing.Color.Transparent
         Me.cboNature.ConnectionString = Nothing
-        Me.cboNature.DataType = DrateTix.FMerge_LookUp.intDataType.cbo_Text
+        Me.cboNature.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNature.DecimalPoint = 0
         Me.cboNature.IncludeField = Nothing
         Me.cboNature.IncludeID = False
@@ -476,7 +476,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboNature.MaxLength = Nothing
         Me.cboNature.Name = "cboNature"
         Me.cboNature.OrderBy = Nothing
-        Me.cboNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.OriginalQuerry
+        Me.cboNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNature.ReturnValue = Nothing
         Me.cboNature.RowsPerPage = 0
         Me.cboNature.SetQuerry = Nothing
@@ -513,7 +513,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboXBRLSet.assemblyName = "ValsaNo"
         Me.cboXBRLSet.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLSet.ConnectionString = Nothing
-        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.cbo_Text
+        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLSet.DecimalPoint = 0
         Me.cboXBRLSet.IncludeField = Nothing
         Me.cboXBRLSet.IncludeID = False
@@ -522,7 +522,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboXBRLSet.MaxLength = Nothing
         Me.cboXBRLSet.Name = "cboXBRLSet"
         Me.cboXBRLSet.OrderBy = Nothing
-        Me.cboXBRLSet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.OriginalQuerry
+        Me.cboXBRLSet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLSet.ReturnValue = Nothing
         Me.cboXBRLSet.RowsPerPage = 0
         Me.cboXBRLSet.SetQuerry = Nothing
@@ -560,7 +560,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboTransType.assemblyName = ""
         Me.cboTransType.BackColor = System.Drawing.Color.Transparent
         Me.cboTransType.ConnectionString = Nothing
-        Me.cboTransType.DataType = DrateTix.FMerge_LookUp.intDataType.cbo_Text
+        Me.cboTransType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTransType.DecimalPoint = 0
         Me.cboTransType.IncludeField = Nothing
         Me.cboTransType.IncludeID = False
@@ -569,7 +569,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboTransType.MaxLength = Nothing
         Me.cboTransType.Name = "cboTransType"
         Me.cboTransType.OrderBy = Nothing
-        Me.cboTransType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.OriginalQuerry
+        Me.cboTransType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTransType.ReturnValue = Nothing
         Me.cboTransType.RowsPerPage = 0
         Me.cboTransType.SetQuerry = Nothing
@@ -666,7 +666,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboObreRixSource.assemblyName = ""
         Me.cboObreRixSource.BackColor = System.Drawing.Color.Transparent
         Me.cboObreRixSource.ConnectionString = Nothing
-        Me.cboObreRixSource.DataType = DrateTix.FMerge_LookUp.intDataType.cbo_Text
+        Me.cboObreRixSource.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboObreRixSource.DecimalPoint = 0
         Me.cboObreRixSource.Enabled = False
         Me.cboObreRixSource.IncludeField = Nothing
@@ -676,7 +676,7 @@ Partial Class M_XBRL_Linkage_OCI
         Me.cboObreRixSource.MaxLength = Nothing
         Me.cboObreRixSource.Name = "cboObreRixSource"
         Me.cboObreRixSource.OrderBy = Nothing
-        Me.cboObreRixSource.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.OriginalQuerry
+        Me.cboObreRixSource.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboObreRixSource.ReturnValue = Nothing
         Me.cboObreRixSource.RowsPerPage = 0
         Me.cboObreRixSource.SetQuerry = Nothing
@@ -711,7 +711,7 @@ Partial Class M_XBRL_Linkage_OCI
         '
         'txtDesc
         '
-        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.str
+        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDesc.Location = New System.Drawing.Point(158, 75)
         Me.txtDesc.MaxLength = 255
         Me.txtDesc.Name = "txtDesc"
@@ -731,7 +731,7 @@ Partial Class M_XBRL_Linkage_OCI
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.str
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(158, 52)
         Me.txtCode.MaxLength = 8
         Me.txtCode.Name = "txtCode"

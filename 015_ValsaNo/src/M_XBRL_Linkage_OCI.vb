@@ -7,7 +7,7 @@ Imports FMergeBusiness.clsData
 ''' per-entity exceptions kept in dgvItem.
 ''' </summary>
 Public Class M_XBRL_Linkage_OCI
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 #Region " Windows Form Designer generated code "
 
     Private pclsMXBRLLinkageCOA As New clsMXBRLLinkageCOA()

@@ -5,7 +5,7 @@ Imports FMergeBusiness.clsCommon
 Imports ValsaNo.clsMXBRLLinkageCOA
 
 Partial Public Class M_XBRL_Linkage_SOCIE
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
 #Region " Declaration "
 

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 Partial Public Class M_XBRL_Linkage_SOCIE
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 #Region "Attribute"
 #End Region
 

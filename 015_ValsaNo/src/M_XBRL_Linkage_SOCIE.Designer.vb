@@ -1,5 +1,5 @@
 Partial Class M_XBRL_Linkage_SOCIE
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -152,7 +152,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboObreRixSource.assemblyName = ""
         Me.cboObreRixSource.BackColor = System.Drawing.Color.Transparent
         Me.cboObreRixSource.ConnectionString = Nothing
-        Me.cboObreRixSource.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboObreRixSource.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboObreRixSource.DecimalPoint = 0
         Me.cboObreRixSource.Enabled = False
         Me.cboObreRixSource.IncludeField = Nothing
@@ -162,7 +162,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboObreRixSource.MaxLength = Nothing
         Me.cboObreRixSource.Name = "cboObreRixSource"
         Me.cboObreRixSource.OrderBy = Nothing
-        Me.cboObreRixSource.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboObreRixSource.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboObreRixSource.ReturnValue = Nothing
         Me.cboObreRixSource.RowsPerPage = 0
         Me.cboObreRixSource.SetQuerry = Nothing
@@ -197,7 +197,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         '
         'txtDesc
         '
-        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDesc.Location = New System.Drawing.Point(158, 75)
         Me.txtDesc.MaxLength = 255
         Me.txtDesc.Name = "txtDesc"
@@ -217,7 +217,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(158, 52)
         Me.txtCode.MaxLength = 8
         Me.txtCode.Name = "txtCode"
@@ -357,7 +357,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboSOCIESubTransTo.assemblyName = ""
         Me.cboSOCIESubTransTo.BackColor = System.Drawing.Color.Transparent
         Me.cboSOCIESubTransTo.ConnectionString = Nothing
-        Me.cboSOCIESubTransTo.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboSOCIESubTransTo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSOCIESubTransTo.DecimalPoint = 0
         Me.cboSOCIESubTransTo.Enabled = False
         Me.cboSOCIESubTransTo.IncludeField = Nothing
@@ -367,7 +367,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboSOCIESubTransTo.MaxLength = Nothing
         Me.cboSOCIESubTransTo.Name = "cboSOCIESubTransTo"
         Me.cboSOCIESubTransTo.OrderBy = Nothing
-        Me.cboSOCIESubTransTo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboSOCIESubTransTo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSOCIESubTransTo.ReturnValue = Nothing
         Me.cboSOCIESubTransTo.RowsPerPage = 0
         Me.cboSOCIESubTransTo.SetQuerry = Nothing
@@ -394,7 +394,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboSOCIESubTransFrom.assemblyName = ""
         Me.cboSOCIESubTransFrom.BackColor = System.Drawing.Color.Transparent
         Me.cboSOCIESubTransFrom.ConnectionString = Nothing
-        Me.cboSOCIESubTransFrom.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboSOCIESubTransFrom.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSOCIESubTransFrom.DecimalPoint = 0
         Me.cboSOCIESubTransFrom.Enabled = False
         Me.cboSOCIESubTransFrom.IncludeField = Nothing
@@ -404,7 +404,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboSOCIESubTransFrom.MaxLength = Nothing
         Me.cboSOCIESubTransFrom.Name = "cboSOCIESubTransFrom"
         Me.cboSOCIESubTransFrom.OrderBy = Nothing
-        Me.cboSOCIESubTransFrom.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboSOCIESubTransFrom.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSOCIESubTransFrom.ReturnValue = Nothing
         Me.cboSOCIESubTransFrom.RowsPerPage = 0
         Me.cboSOCIESubTransFrom.SetQuerry = Nothing
@@ -431,7 +431,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboSOCIEMainTransaction.assemblyName = ""
         Me.cboSOCIEMainTransaction.BackColor = System.Drawing.Color.Transparent
         Me.cboSOCIEMainTransaction.ConnectionString = Nothing
-        Me.cboSOCIEMainTransaction.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboSOCIEMainTransaction.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSOCIEMainTransaction.DecimalPoint = 0
         Me.cboSOCIEMainTransaction.IncludeField = Nothing
         Me.cboSOCIEMainTransaction.IncludeID = False
@@ -440,7 +440,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboSOCIEMainTransaction.MaxLength = Nothing
         Me.cboSOCIEMainTransaction.Name = "cboSOCIEMainTransaction"
         Me.cboSOCIEMainTransaction.OrderBy = Nothing
-        Me.cboSOCIEMainTransaction.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboSOCIEMainTransaction.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSOCIEMainTransaction.ReturnValue = Nothing
         Me.cboSOCIEMainTransaction.RowsPerPage = 0
         Me.cboSOCIEMainTransaction.SetQuerry = Nothing
@@ -462,7 +462,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         'txtColElementText
         '
         Me.txtColElementText.BackColor = System.Drawing.Color.Beige
-        Me.txtColElementText.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtColElementText.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtColElementText.Enabled = False
         Me.txtColElementText.Location = New System.Drawing.Point(216, 152)
         Me.txtColElementText.MaxLength = 255
@@ -491,7 +491,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboXBRLCategory.assemblyName = "ValsaNo"
         Me.cboXBRLCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLCategory.ConnectionString = Nothing
-        Me.cboXBRLCategory.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboXBRLCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLCategory.DecimalPoint = 0
         Me.cboXBRLCategory.Enabled = False
         Me.cboXBRLCategory.IncludeField = Nothing
@@ -501,7 +501,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboXBRLCategory.MaxLength = Nothing
         Me.cboXBRLCategory.Name = "cboXBRLCategory"
         Me.cboXBRLCategory.OrderBy = Nothing
-        Me.cboXBRLCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboXBRLCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLCategory.ReturnValue = Nothing
         Me.cboXBRLCategory.RowsPerPage = 0
         Me.cboXBRLCategory.SetQuerry = Nothing
@@ -528,7 +528,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboXBRLWorksheet.assemblyName = "ValsaNo"
         Me.cboXBRLWorksheet.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLWorksheet.ConnectionString = Nothing
-        Me.cboXBRLWorksheet.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboXBRLWorksheet.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLWorksheet.DecimalPoint = 0
         Me.cboXBRLWorksheet.Enabled = False
         Me.cboXBRLWorksheet.IncludeField = Nothing
@@ -538,7 +538,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboXBRLWorksheet.MaxLength = Nothing
         Me.cboXBRLWorksheet.Name = "cboXBRLWorksheet"
         Me.cboXBRLWorksheet.OrderBy = Nothing
-        Me.cboXBRLWorksheet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboXBRLWorksheet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLWorksheet.ReturnValue = Nothing
         Me.cboXBRLWorksheet.RowsPerPage = 0
         Me.cboXBRLWorksheet.SetQuerry = Nothing
@@ -565,7 +565,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboXBRLItem.assemblyName = "ValsaNo"
         Me.cboXBRLItem.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLItem.ConnectionString = Nothing
-        Me.cboXBRLItem.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboXBRLItem.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLItem.DecimalPoint = 0
         Me.cboXBRLItem.Enabled = False
         Me.cboXBRLItem.IncludeField = Nothing
@@ -575,7 +575,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboXBRLItem.MaxLength = Nothing
         Me.cboXBRLItem.Name = "cboXBRLItem"
         Me.cboXBRLItem.OrderBy = Nothing
-        Me.cboXBRLItem.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboXBRLItem.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLItem.ReturnValue = Nothing
         Me.cboXBRLItem.RowsPerPage = 0
         Me.cboXBRLItem.SetQuerry = Nothing
@@ -597,7 +597,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         'txtElementText
         '
         Me.txtElementText.BackColor = System.Drawing.Color.Beige
-        Me.txtElementText.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtElementText.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtElementText.Enabled = False
         Me.txtElementText.Location = New System.Drawing.Point(216, 300)
         Me.txtElementText.MaxLength = 255
@@ -621,7 +621,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         'txtElementID
         '
         Me.txtElementID.BackColor = System.Drawing.Color.Beige
-        Me.txtElementID.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtElementID.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtElementID.Enabled = False
         Me.txtElementID.Location = New System.Drawing.Point(216, 325)
         Me.txtElementID.MaxLength = 255
@@ -650,7 +650,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboXBRLSection.assemblyName = "ValsaNo"
         Me.cboXBRLSection.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLSection.ConnectionString = Nothing
-        Me.cboXBRLSection.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboXBRLSection.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLSection.DecimalPoint = 0
         Me.cboXBRLSection.Enabled = False
         Me.cboXBRLSection.IncludeField = Nothing
@@ -660,7 +660,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboXBRLSection.MaxLength = Nothing
         Me.cboXBRLSection.Name = "cboXBRLSection"
         Me.cboXBRLSection.OrderBy = Nothing
-        Me.cboXBRLSection.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboXBRLSection.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLSection.ReturnValue = Nothing
         Me.cboXBRLSection.RowsPerPage = 0
         Me.cboXBRLSection.SetQuerry = Nothing
@@ -687,7 +687,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboValueType.assemblyName = ""
         Me.cboValueType.BackColor = System.Drawing.Color.Transparent
         Me.cboValueType.ConnectionString = Nothing
-        Me.cboValueType.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboValueType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboValueType.DecimalPoint = 0
         Me.cboValueType.IncludeField = Nothing
         Me.cboValueType.IncludeID = False
@@ -696,7 +696,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboValueType.MaxLength = Nothing
         Me.cboValueType.Name = "cboValueType"
         Me.cboValueType.OrderBy = Nothing
-        Me.cboValueType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboValueType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboValueType.ReturnValue = Nothing
         Me.cboValueType.RowsPerPage = 0
         Me.cboValueType.SetQuerry = Nothing
@@ -713,7 +713,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboNature.assemblyName = ""
         Me.cboNature.BackColor = System.Drawing.Color.Transparent
         Me.cboNature.ConnectionString = Nothing
-        Me.cboNature.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboNature.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNature.DecimalPoint = 0
         Me.cboNature.IncludeField = Nothing
         Me.cboNature.IncludeID = False
@@ -722,7 +722,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboNature.MaxLength = Nothing
         Me.cboNature.Name = "cboNature"
         Me.cboNature.OrderBy = Nothing
-        Me.cboNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboNature.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNature.ReturnValue = Nothing
         Me.cboNature.RowsPerPage = 0
         Me.cboNature.SetQuerry = Nothing
@@ -759,7 +759,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboXBRLSet.assemblyName = "ValsaNo"
         Me.cboXBRLSet.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLSet.ConnectionString = Nothing
-        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLSet.DecimalPoint = 0
         Me.cboXBRLSet.IncludeField = Nothing
         Me.cboXBRLSet.IncludeID = False
@@ -768,7 +768,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboXBRLSet.MaxLength = Nothing
         Me.cboXBRLSet.Name = "cboXBRLSet"
         Me.cboXBRLSet.OrderBy = Nothing
-        Me.cboXBRLSet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboXBRLSet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLSet.ReturnValue = Nothing
         Me.cboXBRLSet.RowsPerPage = 0
         Me.cboXBRLSet.SetQuerry = Nothing
@@ -796,7 +796,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboSOCIESubCategory.assemblyName = "ValsaNo"
         Me.cboSOCIESubCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboSOCIESubCategory.ConnectionString = Nothing
-        Me.cboSOCIESubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboSOCIESubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSOCIESubCategory.DecimalPoint = 0
         Me.cboSOCIESubCategory.Enabled = False
         Me.cboSOCIESubCategory.IncludeField = Nothing
@@ -806,7 +806,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboSOCIESubCategory.MaxLength = Nothing
         Me.cboSOCIESubCategory.Name = "cboSOCIESubCategory"
         Me.cboSOCIESubCategory.OrderBy = Nothing
-        Me.cboSOCIESubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboSOCIESubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSOCIESubCategory.ReturnValue = Nothing
         Me.cboSOCIESubCategory.RowsPerPage = 0
         Me.cboSOCIESubCategory.SetQuerry = Nothing
@@ -833,7 +833,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboSOCIEMainCategory.assemblyName = "ValsaNo"
         Me.cboSOCIEMainCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboSOCIEMainCategory.ConnectionString = Nothing
-        Me.cboSOCIEMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboSOCIEMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSOCIEMainCategory.DecimalPoint = 0
         Me.cboSOCIEMainCategory.IncludeField = Nothing
         Me.cboSOCIEMainCategory.IncludeID = False
@@ -842,7 +842,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboSOCIEMainCategory.MaxLength = Nothing
         Me.cboSOCIEMainCategory.Name = "cboSOCIEMainCategory"
         Me.cboSOCIEMainCategory.OrderBy = Nothing
-        Me.cboSOCIEMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboSOCIEMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSOCIEMainCategory.ReturnValue = Nothing
         Me.cboSOCIEMainCategory.RowsPerPage = 0
         Me.cboSOCIEMainCategory.SetQuerry = Nothing
@@ -879,7 +879,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboTransType.assemblyName = ""
         Me.cboTransType.BackColor = System.Drawing.Color.Transparent
         Me.cboTransType.ConnectionString = Nothing
-        Me.cboTransType.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboTransType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTransType.DecimalPoint = 0
         Me.cboTransType.IncludeField = Nothing
         Me.cboTransType.IncludeID = False
@@ -888,7 +888,7 @@ Partial Class M_XBRL_Linkage_SOCIE
         Me.cboTransType.MaxLength = Nothing
         Me.cboTransType.Name = "cboTransType"
         Me.cboTransType.OrderBy = Nothing
-        Me.cboTransType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.QuantityTaxonomyQ
+        Me.cboTransType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTransType.ReturnValue = Nothing
         Me.cboTransType.RowsPerPage = 0
         Me.cboTransType.SetQuerry = Nothing

@@ -129,7 +129,7 @@ Partial Class M_XBRL_MainCategory
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.Character
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(195, 102)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -181,7 +181,7 @@ Partial Class M_XBRL_MainCategory
         'txtMainCategoryCode
         '
         Me.txtMainCategoryCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtMainCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.Character
+        Me.txtMainCategoryCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtMainCategoryCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtMainCategoryCode.Location = New System.Drawing.Point(195, 67)
         Me.txtMainCategoryCode.MaxLength = 8
@@ -198,7 +198,7 @@ Partial Class M_XBRL_MainCategory
         Me.cboXBRLSet.assemblyName = "ValsaNo"
         Me.cboXBRLSet.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLSet.ConnectionString = Nothing
-        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.Character
+        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLSet.DecimalPoint = 0
         Me.cboXBRLSet.IncludeField = Nothing
         Me.cboXBRLSet.IncludeID = False
@@ -207,7 +207,7 @@ Partial Class M_XBRL_MainCategory
         Me.cboXBRLSet.MaxLength = Nothing
         Me.cboXBRLSet.Name = "cboXBRLSet"
         Me.cboXBRLSet.OrderBy = Nothing
-        Me.cboXBRLSet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Resource
+        Me.cboXBRLSet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLSet.ReturnValue = Nothing
         Me.cboXBRLSet.RowsPerPage = 0
         Me.cboXBRLSet.SetQuerry = Nothing

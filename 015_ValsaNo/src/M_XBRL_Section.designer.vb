@@ -129,7 +129,7 @@ Partial Class M_XBRL_Section
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumarical
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(195, 102)
         Me.txtDescription.MaxLength = 255
         Me.txtDescription.Name = "txtDescription"
@@ -207,7 +207,7 @@ Partial Class M_XBRL_Section
         Me.cboXBRLSet.assemblyName = "ValsaNo"
         Me.cboXBRLSet.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLSet.ConnectionString = Nothing
-        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumarical
+        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLSet.DecimalPoint = 0
         Me.cboXBRLSet.IncludeField = Nothing
         Me.cboXBRLSet.IncludeID = False
@@ -229,7 +229,7 @@ Partial Class M_XBRL_Section
         'txtSectionCode
         '
         Me.txtSectionCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtSectionCode.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumarical
+        Me.txtSectionCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtSectionCode.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtSectionCode.Location = New System.Drawing.Point(195, 67)
         Me.txtSectionCode.MaxLength = 8

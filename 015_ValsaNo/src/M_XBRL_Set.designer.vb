@@ -105,7 +105,7 @@ Partial Class M_XBRL_Set
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.CharacterData
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtCode.Location = New System.Drawing.Point(378, 75)
         Me.txtCode.MaxLength = 8
@@ -159,7 +159,7 @@ Partial Class M_XBRL_Set
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.CharacterData
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(378, 103)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -196,7 +196,7 @@ Partial Class M_XBRL_Set
         Me.cboCurrency.assemblyName = Nothing
         Me.cboCurrency.BackColor = System.Drawing.Color.Transparent
         Me.cboCurrency.ConnectionString = Nothing
-        Me.cboCurrency.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterData
+        Me.cboCurrency.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCurrency.DecimalPoint = 0
         Me.cboCurrency.Enabled = False
         Me.cboCurrency.IncludeField = Nothing
@@ -206,7 +206,7 @@ Partial Class M_XBRL_Set
         Me.cboCurrency.MaxLength = Nothing
         Me.cboCurrency.Name = "cboCurrency"
         Me.cboCurrency.OrderBy = Nothing
-        Me.cboCurrency.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SpStatement
+        Me.cboCurrency.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboCurrency.ReturnValue = Nothing
         Me.cboCurrency.RowsPerPage = 0
         Me.cboCurrency.SetQuerry = Nothing
@@ -234,7 +234,7 @@ Partial Class M_XBRL_Set
         Me.cboMethodBS.assemblyName = Nothing
         Me.cboMethodBS.BackColor = System.Drawing.Color.Transparent
         Me.cboMethodBS.ConnectionString = Nothing
-        Me.cboMethodBS.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterData
+        Me.cboMethodBS.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMethodBS.DecimalPoint = 0
         Me.cboMethodBS.IncludeField = Nothing
         Me.cboMethodBS.IncludeID = False
@@ -243,7 +243,7 @@ Partial Class M_XBRL_Set
         Me.cboMethodBS.MaxLength = Nothing
         Me.cboMethodBS.Name = "cboMethodBS"
         Me.cboMethodBS.OrderBy = Nothing
-        Me.cboMethodBS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SpStatement
+        Me.cboMethodBS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboMethodBS.ReturnValue = Nothing
         Me.cboMethodBS.RowsPerPage = 0
         Me.cboMethodBS.SetQuerry = Nothing
@@ -260,7 +260,7 @@ Partial Class M_XBRL_Set
         Me.cboMethodPL.assemblyName = Nothing
         Me.cboMethodPL.BackColor = System.Drawing.Color.Transparent
         Me.cboMethodPL.ConnectionString = Nothing
-        Me.cboMethodPL.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterData
+        Me.cboMethodPL.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMethodPL.DecimalPoint = 0
         Me.cboMethodPL.IncludeField = Nothing
         Me.cboMethodPL.IncludeID = False
@@ -269,7 +269,7 @@ Partial Class M_XBRL_Set
         Me.cboMethodPL.MaxLength = Nothing
         Me.cboMethodPL.Name = "cboMethodPL"
         Me.cboMethodPL.OrderBy = Nothing
-        Me.cboMethodPL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SpStatement
+        Me.cboMethodPL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboMethodPL.ReturnValue = Nothing
         Me.cboMethodPL.RowsPerPage = 0
         Me.cboMethodPL.SetQuerry = Nothing

@@ -21,9 +21,9 @@ Partial Class M_XBRL_ShareItem
     Private Sub InitializeComponent()
         Me.lblMainCategoryLine = New System.Windows.Forms.Label()
         Me.lblMainCategory = New System.Windows.Forms.Label()
-        Me.txtElementID = New DrateTix.DralaNor_TextBox()
+        Me.txtElementID = New DrateTix.FMerge_TextBox()
         Me.lblElementID = New System.Windows.Forms.Label()
-        Me.cboXBRLSet = New DrateTix.DralaNor_LookUp()
+        Me.cboXBRLSet = New DrateTix.FMerge_LookUp()
         Me.lblXBRLSet = New System.Windows.Forms.Label()
         Me.tabInfomation.SuspendLayout()
         Me.tabpSummary.SuspendLayout()
@@ -102,7 +102,7 @@ Partial Class M_XBRL_ShareItem
         'txtElementID
         '
         Me.txtElementID.BackColor = System.Drawing.Color.LightYellow
-        Me.txtElementID.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtElementID.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtElementID.Location = New System.Drawing.Point(154, 114)
         Me.txtElementID.MaxLength = 255
         Me.txtElementID.Name = "txtElementID"
@@ -128,7 +128,7 @@ Partial Class M_XBRL_ShareItem
         Me.cboXBRLSet.assemblyName = "ValsaNo"
         Me.cboXBRLSet.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLSet.ConnectionString = Nothing
-        Me.cboXBRLSet.DataType = DrateTix.DralaNor_LookUp.intDataType.String
+        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLSet.DecimalPoint = 0
         Me.cboXBRLSet.IncludeField = Nothing
         Me.cboXBRLSet.IncludeID = False
@@ -137,7 +137,7 @@ Partial Class M_XBRL_ShareItem
         Me.cboXBRLSet.MaxLength = Nothing
         Me.cboXBRLSet.Name = "cboXBRLSet"
         Me.cboXBRLSet.OrderBy = Nothing
-        Me.cboXBRLSet.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.SQLQuerry
+        Me.cboXBRLSet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLSet.ReturnValue = Nothing
         Me.cboXBRLSet.RowsPerPage = 0
         Me.cboXBRLSet.SetQuerry = Nothing
@@ -174,8 +174,8 @@ Partial Class M_XBRL_ShareItem
     End Sub
     Friend WithEvents lblMainCategoryLine As System.Windows.Forms.Label
     Friend WithEvents lblMainCategory As System.Windows.Forms.Label
-    Friend WithEvents txtElementID As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtElementID As DrateTix.FMerge_TextBox
     Friend WithEvents lblElementID As System.Windows.Forms.Label
-    Friend WithEvents cboXBRLSet As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboXBRLSet As DrateTix.FMerge_LookUp
     Friend WithEvents lblXBRLSet As System.Windows.Forms.Label
 End Class

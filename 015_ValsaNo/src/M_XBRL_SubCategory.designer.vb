@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_XBRL_SubCategory
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -115,7 +115,7 @@ Partial Class M_XBRL_SubCategory
         'txtElementText
         '
         Me.txtElementText.BackColor = System.Drawing.Color.LightYellow
-        Me.txtElementText.DataType = DrateTix.FMerge_TextBox.intDataType.GeneralText
+        Me.txtElementText.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtElementText.Location = New System.Drawing.Point(198, 221)
         Me.txtElementText.MaxLength = 255
         Me.txtElementText.Name = "txtElementText"
@@ -136,7 +136,7 @@ Partial Class M_XBRL_SubCategory
         'txtElementID
         '
         Me.txtElementID.BackColor = System.Drawing.Color.LightYellow
-        Me.txtElementID.DataType = DrateTix.FMerge_TextBox.intDataType.GeneralText
+        Me.txtElementID.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtElementID.Location = New System.Drawing.Point(198, 250)
         Me.txtElementID.MaxLength = 255
         Me.txtElementID.Name = "txtElementID"
@@ -162,7 +162,7 @@ Partial Class M_XBRL_SubCategory
         Me.cboXBRLMainCat.assemblyName = "ValsaNo"
         Me.cboXBRLMainCat.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLMainCat.ConnectionString = Nothing
-        Me.cboXBRLMainCat.DataType = DrateTix.FMerge_LookUp.intDataType.GeneralText
+        Me.cboXBRLMainCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLMainCat.DecimalPoint = 0
         Me.cboXBRLMainCat.Enabled = False
         Me.cboXBRLMainCat.IncludeField = Nothing
@@ -172,7 +172,7 @@ Partial Class M_XBRL_SubCategory
         Me.cboXBRLMainCat.MaxLength = Nothing
         Me.cboXBRLMainCat.Name = "cboXBRLMainCat"
         Me.cboXBRLMainCat.OrderBy = Nothing
-        Me.cboXBRLMainCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboXBRLMainCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLMainCat.ReturnValue = Nothing
         Me.cboXBRLMainCat.RowsPerPage = 0
         Me.cboXBRLMainCat.SetQuerry = Nothing
@@ -199,7 +199,7 @@ Partial Class M_XBRL_SubCategory
         Me.cboXBRLSet.assemblyName = "ValsaNo"
         Me.cboXBRLSet.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLSet.ConnectionString = Nothing
-        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.GeneralText
+        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLSet.DecimalPoint = 0
         Me.cboXBRLSet.IncludeField = Nothing
         Me.cboXBRLSet.IncludeID = False
@@ -208,7 +208,7 @@ Partial Class M_XBRL_SubCategory
         Me.cboXBRLSet.MaxLength = Nothing
         Me.cboXBRLSet.Name = "cboXBRLSet"
         Me.cboXBRLSet.OrderBy = Nothing
-        Me.cboXBRLSet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboXBRLSet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLSet.ReturnValue = Nothing
         Me.cboXBRLSet.RowsPerPage = 0
         Me.cboXBRLSet.SetQuerry = Nothing
@@ -252,7 +252,7 @@ Partial Class M_XBRL_SubCategory
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.GeneralText
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(198, 104)
         Me.txtDescription.MaxLength = 255
         Me.txtDescription.Name = "txtDescription"
@@ -273,7 +273,7 @@ Partial Class M_XBRL_SubCategory
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.GeneralText
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtCode.Location = New System.Drawing.Point(198, 75)
         Me.txtCode.MaxLength = 8

@@ -80,7 +80,7 @@ Partial Class Rpt_AdvIntercoAsso_UnrealProfit
         Me.cboType.assemblyName = Nothing
         Me.cboType.BackColor = System.Drawing.Color.Transparent
         Me.cboType.ConnectionString = Nothing
-        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.intString
+        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboType.DecimalPoint = 0
         Me.cboType.IncludeField = Nothing
         Me.cboType.IncludeID = False
@@ -89,7 +89,7 @@ Partial Class Rpt_AdvIntercoAsso_UnrealProfit
         Me.cboType.MaxLength = Nothing
         Me.cboType.Name = "cboType"
         Me.cboType.OrderBy = Nothing
-        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intSQLquerry
+        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboType.ReturnValue = Nothing
         Me.cboType.RowsPerPage = 0
         Me.cboType.SetQuerry = Nothing
@@ -117,7 +117,7 @@ Partial Class Rpt_AdvIntercoAsso_UnrealProfit
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.intString
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -126,7 +126,7 @@ Partial Class Rpt_AdvIntercoAsso_UnrealProfit
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intSQLquerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -154,7 +154,7 @@ Partial Class Rpt_AdvIntercoAsso_UnrealProfit
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.intString
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -163,7 +163,7 @@ Partial Class Rpt_AdvIntercoAsso_UnrealProfit
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intTableQuerry
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -239,7 +239,7 @@ Partial Class Rpt_AdvIntercoAsso_UnrealProfit
         Me.cboLevel.assemblyName = Nothing
         Me.cboLevel.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel.ConnectionString = Nothing
-        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.intString
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel.DecimalPoint = 0
         Me.cboLevel.IncludeField = Nothing
         Me.cboLevel.IncludeID = False
@@ -248,7 +248,7 @@ Partial Class Rpt_AdvIntercoAsso_UnrealProfit
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intSQLquerry
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing

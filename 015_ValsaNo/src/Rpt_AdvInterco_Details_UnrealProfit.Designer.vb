@@ -221,9 +221,9 @@ Partial Class Rpt_AdvInterco_Details_UnrealProfit
         '
         Me.chkSaveUponClosing.BackColor = System.Drawing.Color.Empty
         Me.chkSaveUponClosing.BackColor2 = System.Drawing.Color.Empty
-        Me.chkSaveUponClosing.CheckAlign = Global.FMergeControl.FMerge_CheckBoxThm.Align.Bottom_Left
+        Me.chkSaveUponClosing.CheckAlign = Global.DrateTix.FMerge_CheckBoxThm.Align.BottomLeft
         Me.chkSaveUponClosing.Checked = False
-        Me.chkSaveUponClosing.GradientMode = Global.FMergeControl.LinearGradientMode.Horizontal
+        Me.chkSaveUponClosing.GradientMode = Global.DrateTix.LinearGradientMode.Horizontal
         Me.chkSaveUponClosing.LabelText = "[Check Box Description]"
         Me.chkSaveUponClosing.Location = New System.Drawing.Point(3, 199)
         Me.chkSaveUponClosing.Name = "chkSaveUponClosing"

@@ -146,7 +146,7 @@ Partial Class Rpt_AuditAdjustment_Summary
         Me.cboToEntity.MaxLength = Nothing
         Me.cboToEntity.Name = "cboToEntity"
         Me.cboToEntity.OrderBy = Nothing
-        Me.cboToEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboToEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToEntity.ReturnValue = Nothing
         Me.cboToEntity.RowsPerPage = 0
         Me.cboToEntity.SetQuerry = Nothing
@@ -216,7 +216,7 @@ Partial Class Rpt_AuditAdjustment_Summary
         Me.cboToPeriod.MaxLength = Nothing
         Me.cboToPeriod.Name = "cboToPeriod"
         Me.cboToPeriod.OrderBy = Nothing
-        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLQuerry
+        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToPeriod.ReturnValue = Nothing
         Me.cboToPeriod.RowsPerPage = 0
         Me.cboToPeriod.SetQuerry = Nothing
@@ -242,7 +242,7 @@ Partial Class Rpt_AuditAdjustment_Summary
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLQuerry
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -280,7 +280,7 @@ Partial Class Rpt_AuditAdjustment_Summary
         Me.cboInvestCompany.MaxLength = Nothing
         Me.cboInvestCompany.Name = "cboInvestCompany"
         Me.cboInvestCompany.OrderBy = Nothing
-        Me.cboInvestCompany.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboInvestCompany.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestCompany.ReturnValue = Nothing
         Me.cboInvestCompany.RowsPerPage = 0
         Me.cboInvestCompany.SetQuerry = Nothing
@@ -308,7 +308,7 @@ Partial Class Rpt_AuditAdjustment_Summary
         Me.cboEntitySec.MaxLength = Nothing
         Me.cboEntitySec.Name = "cboEntitySec"
         Me.cboEntitySec.OrderBy = Nothing
-        Me.cboEntitySec.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboEntitySec.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntitySec.ReturnValue = Nothing
         Me.cboEntitySec.RowsPerPage = 0
         Me.cboEntitySec.SetQuerry = Nothing
@@ -336,7 +336,7 @@ Partial Class Rpt_AuditAdjustment_Summary
         Me.cboAggregate.MaxLength = Nothing
         Me.cboAggregate.Name = "cboAggregate"
         Me.cboAggregate.OrderBy = Nothing
-        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAggregate.ReturnValue = Nothing
         Me.cboAggregate.RowsPerPage = 0
         Me.cboAggregate.SetQuerry = Nothing
@@ -364,7 +364,7 @@ Partial Class Rpt_AuditAdjustment_Summary
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -404,7 +404,7 @@ Partial Class Rpt_AuditAdjustment_Summary
         Me.cboFromEntity.MaxLength = Nothing
         Me.cboFromEntity.Name = "cboFromEntity"
         Me.cboFromEntity.OrderBy = Nothing
-        Me.cboFromEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboFromEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromEntity.ReturnValue = Nothing
         Me.cboFromEntity.RowsPerPage = 0
         Me.cboFromEntity.SetQuerry = Nothing

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_CF_EffectExRateChanges_ReconWork
-    Inherits ValsaNo.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -99,7 +99,7 @@ Partial Class Rpt_CF_EffectExRateChanges_ReconWork
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -108,7 +108,7 @@ Partial Class Rpt_CF_EffectExRateChanges_ReconWork
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FMerge_Read
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -125,7 +125,7 @@ Partial Class Rpt_CF_EffectExRateChanges_ReconWork
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -134,7 +134,7 @@ Partial Class Rpt_CF_EffectExRateChanges_ReconWork
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FMerge_Read
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -173,7 +173,7 @@ Partial Class Rpt_CF_EffectExRateChanges_ReconWork
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -182,7 +182,7 @@ Partial Class Rpt_CF_EffectExRateChanges_ReconWork
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ReadOnly
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -237,7 +237,7 @@ Partial Class Rpt_CF_EffectExRateChanges_ReconWork
         'txtExportLocation
         '
         Me.txtExportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExportLocation.Enabled = False
         Me.txtExportLocation.Location = New System.Drawing.Point(133, 165)
         Me.txtExportLocation.Name = "txtExportLocation"
@@ -257,7 +257,7 @@ Partial Class Rpt_CF_EffectExRateChanges_ReconWork
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(134, 191)
         Me.txtFileName.Name = "txtFileName"
         Me.txtFileName.Size = New System.Drawing.Size(315, 20)
@@ -316,7 +316,7 @@ Partial Class Rpt_CF_EffectExRateChanges_ReconWork
         Me.cboOptionType.assemblyName = ""
         Me.cboOptionType.BackColor = System.Drawing.Color.Transparent
         Me.cboOptionType.ConnectionString = Nothing
-        Me.cboOptionType.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboOptionType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOptionType.DecimalPoint = 0
         Me.cboOptionType.IncludeField = Nothing
         Me.cboOptionType.IncludeID = False
@@ -325,7 +325,7 @@ Partial Class Rpt_CF_EffectExRateChanges_ReconWork
         Me.cboOptionType.MaxLength = Nothing
         Me.cboOptionType.Name = "cboOptionType"
         Me.cboOptionType.OrderBy = Nothing
-        Me.cboOptionType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FMerge_Read
+        Me.cboOptionType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOptionType.ReturnValue = Nothing
         Me.cboOptionType.RowsPerPage = 0
         Me.cboOptionType.SetQuerry = Nothing

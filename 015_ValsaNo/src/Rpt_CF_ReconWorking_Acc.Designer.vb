@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_CF_ReconWorking_Acc
-    Inherits ValsaNo.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -86,7 +86,7 @@ Partial Class Rpt_CF_ReconWorking_Acc
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.FM_INTEGER
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -95,7 +95,7 @@ Partial Class Rpt_CF_ReconWorking_Acc
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DATASET_VIEW
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -112,7 +112,7 @@ Partial Class Rpt_CF_ReconWorking_Acc
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.FM_INTEGER
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -121,7 +121,7 @@ Partial Class Rpt_CF_ReconWorking_Acc
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DATASET_VIEW
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -160,7 +160,7 @@ Partial Class Rpt_CF_ReconWorking_Acc
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.FM_INTEGER
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -169,7 +169,7 @@ Partial Class Rpt_CF_ReconWorking_Acc
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FIN_PERIOD
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -220,7 +220,7 @@ Partial Class Rpt_CF_ReconWorking_Acc
         Me.cboOptionType.assemblyName = ""
         Me.cboOptionType.BackColor = System.Drawing.Color.Transparent
         Me.cboOptionType.ConnectionString = Nothing
-        Me.cboOptionType.DataType = DrateTix.FMerge_LookUp.intDataType.FM_INTEGER
+        Me.cboOptionType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOptionType.DecimalPoint = 0
         Me.cboOptionType.IncludeField = Nothing
         Me.cboOptionType.IncludeID = False
@@ -229,7 +229,7 @@ Partial Class Rpt_CF_ReconWorking_Acc
         Me.cboOptionType.MaxLength = Nothing
         Me.cboOptionType.Name = "cboOptionType"
         Me.cboOptionType.OrderBy = Nothing
-        Me.cboOptionType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DATASET_VIEW
+        Me.cboOptionType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOptionType.ReturnValue = Nothing
         Me.cboOptionType.RowsPerPage = 0
         Me.cboOptionType.SetQuerry = Nothing

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_CF_ReconWorking_SOCF_Activity
-    Inherits ValsaNo.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -116,7 +116,7 @@ Partial Class Rpt_CF_ReconWorking_SOCF_Activity
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.strText
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -125,7 +125,7 @@ Partial Class Rpt_CF_ReconWorking_SOCF_Activity
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.strNormal
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -142,7 +142,7 @@ Partial Class Rpt_CF_ReconWorking_SOCF_Activity
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.strText
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -151,7 +151,7 @@ Partial Class Rpt_CF_ReconWorking_SOCF_Activity
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.strNormal
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -190,7 +190,7 @@ Partial Class Rpt_CF_ReconWorking_SOCF_Activity
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.strText
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -199,7 +199,7 @@ Partial Class Rpt_CF_ReconWorking_SOCF_Activity
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.tblRecordBasedTable
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -250,7 +250,7 @@ Partial Class Rpt_CF_ReconWorking_SOCF_Activity
         Me.cboOptionType.assemblyName = ""
         Me.cboOptionType.BackColor = System.Drawing.Color.Transparent
         Me.cboOptionType.ConnectionString = Nothing
-        Me.cboOptionType.DataType = DrateTix.FMerge_LookUp.intDataType.strText
+        Me.cboOptionType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOptionType.DecimalPoint = 0
         Me.cboOptionType.IncludeField = Nothing
         Me.cboOptionType.IncludeID = False
@@ -259,7 +259,7 @@ Partial Class Rpt_CF_ReconWorking_SOCF_Activity
         Me.cboOptionType.MaxLength = Nothing
         Me.cboOptionType.Name = "cboOptionType"
         Me.cboOptionType.OrderBy = Nothing
-        Me.cboOptionType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.strNormal
+        Me.cboOptionType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOptionType.ReturnValue = Nothing
         Me.cboOptionType.RowsPerPage = 0
         Me.cboOptionType.SetQuerry = Nothing

@@ -5,7 +5,7 @@ Imports MelbeTor
 ''' choices, shows them for review and hands them to the report class on Process.
 ''' </summary>
 Public Class Rpt_CF_ReconWorking_SOCF_Activity
-    Inherits ValsaNo.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
 #Region " Inintialize "
 

@@ -122,7 +122,7 @@ Partial Class Rpt_CF_ReconWorking_SubCat_Mov
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_String
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -131,7 +131,7 @@ Partial Class Rpt_CF_ReconWorking_SubCat_Mov
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.AllRecord
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -148,7 +148,7 @@ Partial Class Rpt_CF_ReconWorking_SubCat_Mov
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_String
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -157,7 +157,7 @@ Partial Class Rpt_CF_ReconWorking_SubCat_Mov
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.AllRecord
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -196,7 +196,7 @@ Partial Class Rpt_CF_ReconWorking_SubCat_Mov
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_String
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -205,7 +205,7 @@ Partial Class Rpt_CF_ReconWorking_SubCat_Mov
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Querry_SP
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -256,7 +256,7 @@ Partial Class Rpt_CF_ReconWorking_SubCat_Mov
         Me.cboOptionType.assemblyName = ""
         Me.cboOptionType.BackColor = System.Drawing.Color.Transparent
         Me.cboOptionType.ConnectionString = Nothing
-        Me.cboOptionType.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_String
+        Me.cboOptionType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOptionType.DecimalPoint = 0
         Me.cboOptionType.IncludeField = Nothing
         Me.cboOptionType.IncludeID = False
@@ -265,7 +265,7 @@ Partial Class Rpt_CF_ReconWorking_SubCat_Mov
         Me.cboOptionType.MaxLength = Nothing
         Me.cboOptionType.Name = "cboOptionType"
         Me.cboOptionType.OrderBy = Nothing
-        Me.cboOptionType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.AllRecord
+        Me.cboOptionType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOptionType.ReturnValue = Nothing
         Me.cboOptionType.RowsPerPage = 0
         Me.cboOptionType.SetQuerry = Nothing
@@ -442,7 +442,7 @@ Partial Class Rpt_CF_ReconWorking_SubCat_Mov
         Me.cboSubCategory.assemblyName = Nothing
         Me.cboSubCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboSubCategory.ConnectionString = Nothing
-        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_String
+        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSubCategory.DecimalPoint = 0
         Me.cboSubCategory.IncludeField = Nothing
         Me.cboSubCategory.IncludeID = False
@@ -451,7 +451,7 @@ Partial Class Rpt_CF_ReconWorking_SubCat_Mov
         Me.cboSubCategory.MaxLength = Nothing
         Me.cboSubCategory.Name = "cboSubCategory"
         Me.cboSubCategory.OrderBy = Nothing
-        Me.cboSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.AllRecord
+        Me.cboSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSubCategory.ReturnValue = Nothing
         Me.cboSubCategory.RowsPerPage = 0
         Me.cboSubCategory.SetQuerry = Nothing

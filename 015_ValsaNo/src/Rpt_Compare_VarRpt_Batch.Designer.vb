@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_Compare_VarRpt_Batch
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -154,7 +154,7 @@ Partial Class Rpt_Compare_VarRpt_Batch
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.stg
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -163,7 +163,7 @@ Partial Class Rpt_Compare_VarRpt_Batch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.RecordSet
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -190,7 +190,7 @@ Partial Class Rpt_Compare_VarRpt_Batch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.stg
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -199,7 +199,7 @@ Partial Class Rpt_Compare_VarRpt_Batch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableView
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -220,7 +220,7 @@ Partial Class Rpt_Compare_VarRpt_Batch
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.gen
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Location = New System.Drawing.Point(142, 59)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True
@@ -317,7 +317,7 @@ Partial Class Rpt_Compare_VarRpt_Batch
         Me.cboVersion.assemblyName = ""
         Me.cboVersion.BackColor = System.Drawing.Color.Transparent
         Me.cboVersion.ConnectionString = Nothing
-        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.stg
+        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboVersion.DecimalPoint = 0
         Me.cboVersion.IncludeField = Nothing
         Me.cboVersion.IncludeID = False
@@ -326,7 +326,7 @@ Partial Class Rpt_Compare_VarRpt_Batch
         Me.cboVersion.MaxLength = Nothing
         Me.cboVersion.Name = "cboVersion"
         Me.cboVersion.OrderBy = Nothing
-        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableView
+        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboVersion.ReturnValue = Nothing
         Me.cboVersion.RowsPerPage = 0
         Me.cboVersion.SetQuerry = Nothing

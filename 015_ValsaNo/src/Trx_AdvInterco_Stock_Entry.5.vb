@@ -6,7 +6,7 @@ Imports RalviRel.clsTranslate
 Imports Microsoft.Office.Interop
 
 Partial Public Class Trx_AdvInterco_Stock_Entry
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
 #Region " Standard Form event "
 

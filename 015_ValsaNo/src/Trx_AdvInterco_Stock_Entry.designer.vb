@@ -134,7 +134,7 @@ Partial Class Trx_AdvInterco_Stock_Entry
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.intVarchar
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -143,7 +143,7 @@ Partial Class Trx_AdvInterco_Stock_Entry
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intLookup
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -170,7 +170,7 @@ Partial Class Trx_AdvInterco_Stock_Entry
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.intVarchar
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -179,7 +179,7 @@ Partial Class Trx_AdvInterco_Stock_Entry
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intQuerry
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -414,7 +414,7 @@ Partial Class Trx_AdvInterco_Stock_Entry
         'numAddAvrRate
         '
         Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.intNumber
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddAvrRate.Location = New System.Drawing.Point(487, 128)
@@ -427,7 +427,7 @@ Partial Class Trx_AdvInterco_Stock_Entry
         '
         'numAddAvrDesc
         '
-        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.intVarchar
+        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrDesc.Enabled = False
         Me.numAddAvrDesc.Location = New System.Drawing.Point(336, 128)
         Me.numAddAvrDesc.Name = "numAddAvrDesc"
@@ -438,7 +438,7 @@ Partial Class Trx_AdvInterco_Stock_Entry
         '
         'numAddAvrCode
         '
-        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.intVarchar
+        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrCode.Enabled = False
         Me.numAddAvrCode.Location = New System.Drawing.Point(269, 128)
         Me.numAddAvrCode.Name = "numAddAvrCode"
@@ -480,7 +480,7 @@ Partial Class Trx_AdvInterco_Stock_Entry
         Me.cboImmediateHolding.assemblyName = "ObreRix"
         Me.cboImmediateHolding.BackColor = System.Drawing.Color.Transparent
         Me.cboImmediateHolding.ConnectionString = Nothing
-        Me.cboImmediateHolding.DataType = DrateTix.FMerge_LookUp.intDataType.intVarchar
+        Me.cboImmediateHolding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboImmediateHolding.DecimalPoint = 0
         Me.cboImmediateHolding.IncludeField = Nothing
         Me.cboImmediateHolding.IncludeID = False
@@ -489,7 +489,7 @@ Partial Class Trx_AdvInterco_Stock_Entry
         Me.cboImmediateHolding.MaxLength = Nothing
         Me.cboImmediateHolding.Name = "cboImmediateHolding"
         Me.cboImmediateHolding.OrderBy = Nothing
-        Me.cboImmediateHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intLookup
+        Me.cboImmediateHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboImmediateHolding.ReturnValue = Nothing
         Me.cboImmediateHolding.RowsPerPage = 0
         Me.cboImmediateHolding.SetQuerry = Nothing

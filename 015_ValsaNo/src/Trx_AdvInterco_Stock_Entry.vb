@@ -4,7 +4,7 @@ Imports DrateTix
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class Trx_AdvInterco_Stock_Entry
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     '************************************************************************************************' 
     '   Purpose	    :   To store the value of Advanced Intercompany stock entry

@@ -116,7 +116,7 @@ Partial Class Trx_AdvInterco_Stock_SubGroupExport
         'txtDefaultLoc
         '
         Me.txtDefaultLoc.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtDefaultLoc.DataType = DrateTix.FMerge_TextBox.intDataType.Numeric
+        Me.txtDefaultLoc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDefaultLoc.Enabled = False
         Me.txtDefaultLoc.Location = New System.Drawing.Point(122, 72)
         Me.txtDefaultLoc.Name = "txtDefaultLoc"
@@ -158,7 +158,7 @@ Partial Class Trx_AdvInterco_Stock_SubGroupExport
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.Numeric
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(122, 99)
         Me.txtFileName.Name = "txtFileName"
         Me.txtFileName.Size = New System.Drawing.Size(326, 20)
@@ -182,7 +182,7 @@ Partial Class Trx_AdvInterco_Stock_SubGroupExport
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -191,7 +191,7 @@ Partial Class Trx_AdvInterco_Stock_SubGroupExport
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.View_Table
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -229,7 +229,7 @@ Partial Class Trx_AdvInterco_Stock_SubGroupExport
         Me.cboExclusion.assemblyName = "ValsaNo"
         Me.cboExclusion.BackColor = System.Drawing.Color.Transparent
         Me.cboExclusion.ConnectionString = Nothing
-        Me.cboExclusion.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboExclusion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboExclusion.DecimalPoint = 0
         Me.cboExclusion.IncludeField = Nothing
         Me.cboExclusion.IncludeID = False
@@ -267,7 +267,7 @@ Partial Class Trx_AdvInterco_Stock_SubGroupExport
         Me.cboExportOption.assemblyName = Nothing
         Me.cboExportOption.BackColor = System.Drawing.Color.Transparent
         Me.cboExportOption.ConnectionString = Nothing
-        Me.cboExportOption.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboExportOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboExportOption.DecimalPoint = 0
         Me.cboExportOption.IncludeField = Nothing
         Me.cboExportOption.IncludeID = False

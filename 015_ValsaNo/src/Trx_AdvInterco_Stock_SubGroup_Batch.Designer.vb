@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_AdvInterco_Stock_SubGroup_Batch
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -131,7 +131,7 @@ Partial Class Trx_AdvInterco_Stock_SubGroup_Batch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -161,7 +161,7 @@ Partial Class Trx_AdvInterco_Stock_SubGroup_Batch
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.Normal
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Location = New System.Drawing.Point(148, 59)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True
@@ -196,7 +196,7 @@ Partial Class Trx_AdvInterco_Stock_SubGroup_Batch
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -205,7 +205,7 @@ Partial Class Trx_AdvInterco_Stock_SubGroup_Batch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.PeriodQueryFinancialSetUp
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -307,7 +307,7 @@ Partial Class Trx_AdvInterco_Stock_SubGroup_Batch
         Me.cboImportOption.assemblyName = ""
         Me.cboImportOption.BackColor = System.Drawing.Color.Transparent
         Me.cboImportOption.ConnectionString = Nothing
-        Me.cboImportOption.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboImportOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboImportOption.DecimalPoint = 0
         Me.cboImportOption.IncludeField = Nothing
         Me.cboImportOption.IncludeID = False

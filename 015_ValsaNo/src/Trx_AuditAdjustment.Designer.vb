@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_AuditAdjustment
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -285,7 +285,7 @@ Partial Class Trx_AuditAdjustment
         'txtJournalNo
         '
         Me.txtJournalNo.BackColor = System.Drawing.Color.LightYellow
-        Me.txtJournalNo.DataType = DrateTix.FMerge_TextBox.intDataType.STR
+        Me.txtJournalNo.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtJournalNo.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtJournalNo.Location = New System.Drawing.Point(137, 90)
         Me.txtJournalNo.Name = "txtJournalNo"
@@ -295,7 +295,7 @@ Partial Class Trx_AuditAdjustment
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.STR
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(681, 450)
@@ -307,7 +307,7 @@ Partial Class Trx_AuditAdjustment
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.STR
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(823, 450)
@@ -325,7 +325,7 @@ Partial Class Trx_AuditAdjustment
         Me.cboInvestingCo.assemblyName = "ObreRix"
         Me.cboInvestingCo.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestingCo.ConnectionString = Nothing
-        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.STR
+        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestingCo.DecimalPoint = 0
         Me.cboInvestingCo.IncludeField = Nothing
         Me.cboInvestingCo.IncludeID = False
@@ -334,7 +334,7 @@ Partial Class Trx_AuditAdjustment
         Me.cboInvestingCo.MaxLength = Nothing
         Me.cboInvestingCo.Name = "cboInvestingCo"
         Me.cboInvestingCo.OrderBy = Nothing
-        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Grid
+        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCo.ReturnValue = Nothing
         Me.cboInvestingCo.RowsPerPage = 0
         Me.cboInvestingCo.SetQuerry = Nothing
@@ -364,7 +364,7 @@ Partial Class Trx_AuditAdjustment
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.STR
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -373,7 +373,7 @@ Partial Class Trx_AuditAdjustment
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Grid
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -394,7 +394,7 @@ Partial Class Trx_AuditAdjustment
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.STR
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemarks.Location = New System.Drawing.Point(75, 448)
         Me.txtRemarks.Multiline = True
@@ -438,7 +438,7 @@ Partial Class Trx_AuditAdjustment
         Me.cboPeriod.assemblyName = Nothing
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.STR
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -447,7 +447,7 @@ Partial Class Trx_AuditAdjustment
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Grid
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -459,7 +459,7 @@ Partial Class Trx_AuditAdjustment
         '
         'txtDiff
         '
-        Me.txtDiff.DataType = DrateTix.FMerge_TextBox.intDataType.STR
+        Me.txtDiff.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDiff.Enabled = False
         Me.txtDiff.Location = New System.Drawing.Point(681, 477)
         Me.txtDiff.Name = "txtDiff"
@@ -479,7 +479,7 @@ Partial Class Trx_AuditAdjustment
         '
         'txtAggregate
         '
-        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.STR
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate.Location = New System.Drawing.Point(582, 63)
         Me.txtAggregate.Name = "txtAggregate"
         Me.txtAggregate.Size = New System.Drawing.Size(280, 20)
@@ -517,7 +517,7 @@ Partial Class Trx_AuditAdjustment
         Me.cboAggregate.assemblyName = "ObreRix"
         Me.cboAggregate.BackColor = System.Drawing.Color.Transparent
         Me.cboAggregate.ConnectionString = Nothing
-        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.STR
+        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAggregate.DecimalPoint = 0
         Me.cboAggregate.IncludeField = Nothing
         Me.cboAggregate.IncludeID = False
@@ -526,7 +526,7 @@ Partial Class Trx_AuditAdjustment
         Me.cboAggregate.MaxLength = Nothing
         Me.cboAggregate.Name = "cboAggregate"
         Me.cboAggregate.OrderBy = Nothing
-        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Grid
+        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAggregate.ReturnValue = Nothing
         Me.cboAggregate.RowsPerPage = 0
         Me.cboAggregate.SetQuerry = Nothing

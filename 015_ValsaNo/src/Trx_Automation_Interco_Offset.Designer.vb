@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_Automation_Interco_Offset
-    Inherits FMergeBusiness.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -160,7 +160,7 @@ Partial Class Trx_Automation_Interco_Offset
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.StringType
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -169,7 +169,7 @@ Partial Class Trx_Automation_Interco_Offset
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DisplayLookUp
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -196,7 +196,7 @@ Partial Class Trx_Automation_Interco_Offset
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.StringType
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -205,7 +205,7 @@ Partial Class Trx_Automation_Interco_Offset
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookUp
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -226,7 +226,7 @@ Partial Class Trx_Automation_Interco_Offset
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.Description
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Location = New System.Drawing.Point(142, 83)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True
@@ -357,7 +357,7 @@ Partial Class Trx_Automation_Interco_Offset
         Me.cboImportOption.assemblyName = ""
         Me.cboImportOption.BackColor = System.Drawing.Color.Transparent
         Me.cboImportOption.ConnectionString = Nothing
-        Me.cboImportOption.DataType = DrateTix.FMerge_LookUp.intDataType.StringType
+        Me.cboImportOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboImportOption.DecimalPoint = 0
         Me.cboImportOption.IncludeField = Nothing
         Me.cboImportOption.IncludeID = False
@@ -366,7 +366,7 @@ Partial Class Trx_Automation_Interco_Offset
         Me.cboImportOption.MaxLength = Nothing
         Me.cboImportOption.Name = "cboImportOption"
         Me.cboImportOption.OrderBy = Nothing
-        Me.cboImportOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookUp
+        Me.cboImportOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboImportOption.ReturnValue = Nothing
         Me.cboImportOption.RowsPerPage = 0
         Me.cboImportOption.SetQuerry = Nothing
@@ -393,7 +393,7 @@ Partial Class Trx_Automation_Interco_Offset
         Me.cboExportOption.assemblyName = Nothing
         Me.cboExportOption.BackColor = System.Drawing.Color.Transparent
         Me.cboExportOption.ConnectionString = Nothing
-        Me.cboExportOption.DataType = DrateTix.FMerge_LookUp.intDataType.StringType
+        Me.cboExportOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboExportOption.DecimalPoint = 0
         Me.cboExportOption.IncludeField = Nothing
         Me.cboExportOption.IncludeID = False
@@ -402,7 +402,7 @@ Partial Class Trx_Automation_Interco_Offset
         Me.cboExportOption.MaxLength = Nothing
         Me.cboExportOption.Name = "cboExportOption"
         Me.cboExportOption.OrderBy = Nothing
-        Me.cboExportOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookUp
+        Me.cboExportOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboExportOption.ReturnValue = Nothing
         Me.cboExportOption.RowsPerPage = 0
         Me.cboExportOption.SetQuerry = Nothing

@@ -252,7 +252,7 @@ Partial Class Trx_BatchImportMapping
         Me.cboEffectivePeriod.assemblyName = "ObreRix"
         Me.cboEffectivePeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboEffectivePeriod.ConnectionString = Nothing
-        Me.cboEffectivePeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboEffectivePeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEffectivePeriod.DecimalPoint = 0
         Me.cboEffectivePeriod.IncludeField = Nothing
         Me.cboEffectivePeriod.IncludeID = False
@@ -261,7 +261,7 @@ Partial Class Trx_BatchImportMapping
         Me.cboEffectivePeriod.MaxLength = Nothing
         Me.cboEffectivePeriod.Name = "cboEffectivePeriod"
         Me.cboEffectivePeriod.OrderBy = Nothing
-        Me.cboEffectivePeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DataBase
+        Me.cboEffectivePeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEffectivePeriod.ReturnValue = Nothing
         Me.cboEffectivePeriod.RowsPerPage = 0
         Me.cboEffectivePeriod.SetQuerry = Nothing
@@ -293,7 +293,7 @@ Partial Class Trx_BatchImportMapping
         '
         'txtEffectiveYear
         '
-        Me.txtEffectiveYear.DataType = DrateTix.FMerge_TextBox.intDataType.[Char]
+        Me.txtEffectiveYear.DataType = DrateTix.FMerge_TextBox.intDataType.[String]
         Me.txtEffectiveYear.Enabled = False
         Me.txtEffectiveYear.Location = New System.Drawing.Point(68, 49)
         Me.txtEffectiveYear.MaxLength = 255
@@ -398,7 +398,7 @@ Partial Class Trx_BatchImportMapping
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -407,7 +407,7 @@ Partial Class Trx_BatchImportMapping
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DataBase
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -439,7 +439,7 @@ Partial Class Trx_BatchImportMapping
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.[Char]
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.[String]
         Me.txtImportLocation.Location = New System.Drawing.Point(142, 51)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True
@@ -486,7 +486,7 @@ Partial Class Trx_BatchImportMapping
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -495,7 +495,7 @@ Partial Class Trx_BatchImportMapping
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DataGridView
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing

@@ -224,7 +224,7 @@ Partial Class Trx_BatchImportTBAssociate
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterData
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -265,7 +265,7 @@ Partial Class Trx_BatchImportTBAssociate
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.CharacterData
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Location = New System.Drawing.Point(142, 41)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True
@@ -311,7 +311,7 @@ Partial Class Trx_BatchImportTBAssociate
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterData
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -320,7 +320,7 @@ Partial Class Trx_BatchImportTBAssociate
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.CustomizeSQL
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing

@@ -1,5 +1,5 @@
 Partial Class Trx_CFReconWorkingTool
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents lblDetailLine As System.Windows.Forms.Label
     Friend WithEvents lblDetails As System.Windows.Forms.Label

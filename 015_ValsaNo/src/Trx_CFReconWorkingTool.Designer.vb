@@ -1,5 +1,5 @@
 Partial Class Trx_CFReconWorkingTool
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -442,7 +442,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -451,7 +451,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Values
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -478,7 +478,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboGroup.assemblyName = "ObreRix"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -487,7 +487,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Values
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -524,7 +524,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -533,7 +533,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Combo
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -611,7 +611,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboSortBy.assemblyName = ""
         Me.cboSortBy.BackColor = System.Drawing.Color.Transparent
         Me.cboSortBy.ConnectionString = Nothing
-        Me.cboSortBy.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboSortBy.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSortBy.DecimalPoint = 0
         Me.cboSortBy.IncludeField = Nothing
         Me.cboSortBy.IncludeID = False
@@ -620,7 +620,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboSortBy.MaxLength = Nothing
         Me.cboSortBy.Name = "cboSortBy"
         Me.cboSortBy.OrderBy = Nothing
-        Me.cboSortBy.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Values
+        Me.cboSortBy.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSortBy.ReturnValue = Nothing
         Me.cboSortBy.RowsPerPage = 0
         Me.cboSortBy.SetQuerry = Nothing
@@ -641,8 +641,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtReconWorkingTotal
         '
-        Me.txtReconWorkingTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtReconWorkingTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtReconWorkingTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtReconWorkingTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtReconWorkingTotal.DecimalPoint = 0
         Me.txtReconWorkingTotal.Enabled = False
         Me.txtReconWorkingTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -772,8 +772,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovInternalCFFinancingActivity
         '
-        Me.txtMovInternalCFFinancingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovInternalCFFinancingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovInternalCFFinancingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovInternalCFFinancingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovInternalCFFinancingActivity.DecimalPoint = 0
         Me.txtMovInternalCFFinancingActivity.Enabled = False
         Me.txtMovInternalCFFinancingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -787,8 +787,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovExternalCFFinancingActivity
         '
-        Me.txtMovExternalCFFinancingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovExternalCFFinancingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovExternalCFFinancingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovExternalCFFinancingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovExternalCFFinancingActivity.DecimalPoint = 0
         Me.txtMovExternalCFFinancingActivity.Enabled = False
         Me.txtMovExternalCFFinancingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -808,7 +808,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboSubCategory.assemblyName = Nothing
         Me.cboSubCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboSubCategory.ConnectionString = Nothing
-        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSubCategory.DecimalPoint = 0
         Me.cboSubCategory.IncludeField = Nothing
         Me.cboSubCategory.IncludeID = False
@@ -817,7 +817,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboSubCategory.MaxLength = Nothing
         Me.cboSubCategory.Name = "cboSubCategory"
         Me.cboSubCategory.OrderBy = Nothing
-        Me.cboSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Values
+        Me.cboSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSubCategory.ReturnValue = Nothing
         Me.cboSubCategory.RowsPerPage = 0
         Me.cboSubCategory.SetQuerry = Nothing
@@ -839,8 +839,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovExternalCfInvestingActivity
         '
-        Me.txtMovExternalCfInvestingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovExternalCfInvestingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovExternalCfInvestingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovExternalCfInvestingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovExternalCfInvestingActivity.DecimalPoint = 0
         Me.txtMovExternalCfInvestingActivity.Enabled = False
         Me.txtMovExternalCfInvestingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -854,8 +854,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovInternalCfInvestingActivity
         '
-        Me.txtMovInternalCfInvestingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovInternalCfInvestingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovInternalCfInvestingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovInternalCfInvestingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovInternalCfInvestingActivity.DecimalPoint = 0
         Me.txtMovInternalCfInvestingActivity.Enabled = False
         Me.txtMovInternalCfInvestingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -897,8 +897,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovExternalCFOperatingActivity
         '
-        Me.txtMovExternalCFOperatingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovExternalCFOperatingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovExternalCFOperatingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovExternalCFOperatingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovExternalCFOperatingActivity.DecimalPoint = 0
         Me.txtMovExternalCFOperatingActivity.Enabled = False
         Me.txtMovExternalCFOperatingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -912,8 +912,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovInternalCFOperatingActivity
         '
-        Me.txtMovInternalCFOperatingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovInternalCFOperatingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovInternalCFOperatingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovInternalCFOperatingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovInternalCFOperatingActivity.DecimalPoint = 0
         Me.txtMovInternalCFOperatingActivity.Enabled = False
         Me.txtMovInternalCFOperatingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1073,8 +1073,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovNetVariance
         '
-        Me.txtMovNetVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovNetVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovNetVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovNetVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovNetVariance.DecimalPoint = 0
         Me.txtMovNetVariance.Enabled = False
         Me.txtMovNetVariance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1088,8 +1088,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovWorkingCapital
         '
-        Me.txtMovWorkingCapital.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovWorkingCapital.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovWorkingCapital.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovWorkingCapital.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovWorkingCapital.DecimalPoint = 0
         Me.txtMovWorkingCapital.Enabled = False
         Me.txtMovWorkingCapital.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1103,8 +1103,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovSubTotal
         '
-        Me.txtMovSubTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovSubTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovSubTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovSubTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovSubTotal.DecimalPoint = 0
         Me.txtMovSubTotal.Enabled = False
         Me.txtMovSubTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1118,8 +1118,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovForex
         '
-        Me.txtMovForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovForex.DecimalPoint = 0
         Me.txtMovForex.Enabled = False
         Me.txtMovForex.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1133,8 +1133,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovNCIAcqDisp
         '
-        Me.txtMovNCIAcqDisp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovNCIAcqDisp.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovNCIAcqDisp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovNCIAcqDisp.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovNCIAcqDisp.DecimalPoint = 0
         Me.txtMovNCIAcqDisp.Enabled = False
         Me.txtMovNCIAcqDisp.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1148,8 +1148,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovNonCash
         '
-        Me.txtMovNonCash.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovNonCash.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovNonCash.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovNonCash.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovNonCash.DecimalPoint = 0
         Me.txtMovNonCash.Enabled = False
         Me.txtMovNonCash.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1163,8 +1163,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovTransfer
         '
-        Me.txtMovTransfer.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovTransfer.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovTransfer.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovTransfer.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovTransfer.DecimalPoint = 0
         Me.txtMovTransfer.Enabled = False
         Me.txtMovTransfer.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1178,8 +1178,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovCFFinancingActivity
         '
-        Me.txtMovCFFinancingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovCFFinancingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovCFFinancingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovCFFinancingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovCFFinancingActivity.DecimalPoint = 0
         Me.txtMovCFFinancingActivity.Enabled = False
         Me.txtMovCFFinancingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1193,8 +1193,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovCfInvestingActivity
         '
-        Me.txtMovCfInvestingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovCfInvestingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovCfInvestingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovCfInvestingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovCfInvestingActivity.DecimalPoint = 0
         Me.txtMovCfInvestingActivity.Enabled = False
         Me.txtMovCfInvestingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1208,8 +1208,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovCFOperatingActivity
         '
-        Me.txtMovCFOperatingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovCFOperatingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovCFOperatingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovCFOperatingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovCFOperatingActivity.DecimalPoint = 0
         Me.txtMovCFOperatingActivity.Enabled = False
         Me.txtMovCFOperatingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1223,8 +1223,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtMovBalBFCF
         '
-        Me.txtMovBalBFCF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtMovBalBFCF.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMovBalBFCF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMovBalBFCF.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMovBalBFCF.DecimalPoint = 0
         Me.txtMovBalBFCF.Enabled = False
         Me.txtMovBalBFCF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1484,7 +1484,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboLevel.assemblyName = Nothing
         Me.cboLevel.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel.ConnectionString = Nothing
-        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel.DecimalPoint = 0
         Me.cboLevel.IncludeField = Nothing
         Me.cboLevel.IncludeID = False
@@ -1493,7 +1493,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Values
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing
@@ -1537,8 +1537,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFEffect
         '
-        Me.txtSOCFEffect.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFEffect.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFEffect.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFEffect.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFEffect.DecimalPoint = 0
         Me.txtSOCFEffect.Enabled = False
         Me.txtSOCFEffect.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1552,8 +1552,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFExternalCFFinancingActivity
         '
-        Me.txtSOCFExternalCFFinancingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFExternalCFFinancingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFExternalCFFinancingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFExternalCFFinancingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFExternalCFFinancingActivity.DecimalPoint = 0
         Me.txtSOCFExternalCFFinancingActivity.Enabled = False
         Me.txtSOCFExternalCFFinancingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1577,8 +1577,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFExternalCFInvestingActivity
         '
-        Me.txtSOCFExternalCFInvestingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFExternalCFInvestingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFExternalCFInvestingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFExternalCFInvestingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFExternalCFInvestingActivity.DecimalPoint = 0
         Me.txtSOCFExternalCFInvestingActivity.Enabled = False
         Me.txtSOCFExternalCFInvestingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1592,8 +1592,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFVar
         '
-        Me.txtSOCFVar.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFVar.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFVar.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFVar.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFVar.DecimalPoint = 0
         Me.txtSOCFVar.Enabled = False
         Me.txtSOCFVar.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1607,8 +1607,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFExternalCFOperatingActivity
         '
-        Me.txtSOCFExternalCFOperatingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFExternalCFOperatingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFExternalCFOperatingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFExternalCFOperatingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFExternalCFOperatingActivity.DecimalPoint = 0
         Me.txtSOCFExternalCFOperatingActivity.Enabled = False
         Me.txtSOCFExternalCFOperatingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1645,8 +1645,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFBalCF
         '
-        Me.txtSOCFBalCF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFBalCF.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFBalCF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFBalCF.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFBalCF.DecimalPoint = 0
         Me.txtSOCFBalCF.Enabled = False
         Me.txtSOCFBalCF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1671,8 +1671,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFBalBF
         '
-        Me.txtSOCFBalBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFBalBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFBalBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFBalBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFBalBF.DecimalPoint = 0
         Me.txtSOCFBalBF.Enabled = False
         Me.txtSOCFBalBF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1697,8 +1697,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFCFFinancingActivity
         '
-        Me.txtSOCFCFFinancingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFCFFinancingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFCFFinancingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFCFFinancingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFCFFinancingActivity.DecimalPoint = 0
         Me.txtSOCFCFFinancingActivity.Enabled = False
         Me.txtSOCFCFFinancingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1723,8 +1723,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFNoncash
         '
-        Me.txtSOCFNoncash.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFNoncash.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFNoncash.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFNoncash.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFNoncash.DecimalPoint = 0
         Me.txtSOCFNoncash.Enabled = False
         Me.txtSOCFNoncash.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1846,8 +1846,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFEnd
         '
-        Me.txtSOCFEnd.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFEnd.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFEnd.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFEnd.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFEnd.DecimalPoint = 0
         Me.txtSOCFEnd.Enabled = False
         Me.txtSOCFEnd.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1861,8 +1861,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFNetIncreaseDescrese
         '
-        Me.txtSOCFNetIncreaseDescrese.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFNetIncreaseDescrese.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFNetIncreaseDescrese.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFNetIncreaseDescrese.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFNetIncreaseDescrese.DecimalPoint = 0
         Me.txtSOCFNetIncreaseDescrese.Enabled = False
         Me.txtSOCFNetIncreaseDescrese.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1876,8 +1876,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFCFInvestingActivity
         '
-        Me.txtSOCFCFInvestingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFCFInvestingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFCFInvestingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFCFInvestingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFCFInvestingActivity.DecimalPoint = 0
         Me.txtSOCFCFInvestingActivity.Enabled = False
         Me.txtSOCFCFInvestingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1891,8 +1891,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFCFOperatingActivity
         '
-        Me.txtSOCFCFOperatingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFCFOperatingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFCFOperatingActivity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFCFOperatingActivity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFCFOperatingActivity.DecimalPoint = 0
         Me.txtSOCFCFOperatingActivity.Enabled = False
         Me.txtSOCFCFOperatingActivity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1906,8 +1906,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFWorkingCapital
         '
-        Me.txtSOCFWorkingCapital.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFWorkingCapital.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFWorkingCapital.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFWorkingCapital.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFWorkingCapital.DecimalPoint = 0
         Me.txtSOCFWorkingCapital.Enabled = False
         Me.txtSOCFWorkingCapital.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1921,8 +1921,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFOperating
         '
-        Me.txtSOCFOperating.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFOperating.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFOperating.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFOperating.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFOperating.DecimalPoint = 0
         Me.txtSOCFOperating.Enabled = False
         Me.txtSOCFOperating.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1936,8 +1936,8 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtSOCFProfit
         '
-        Me.txtSOCFProfit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.DefaultNegative
-        Me.txtSOCFProfit.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtSOCFProfit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSOCFProfit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCFProfit.DecimalPoint = 0
         Me.txtSOCFProfit.Enabled = False
         Me.txtSOCFProfit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2098,7 +2098,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboOptionType.assemblyName = ""
         Me.cboOptionType.BackColor = System.Drawing.Color.Transparent
         Me.cboOptionType.ConnectionString = Nothing
-        Me.cboOptionType.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboOptionType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOptionType.DecimalPoint = 0
         Me.cboOptionType.IncludeField = Nothing
         Me.cboOptionType.IncludeID = False
@@ -2107,7 +2107,7 @@ Partial Class Trx_CFReconWorkingTool
         Me.cboOptionType.MaxLength = Nothing
         Me.cboOptionType.Name = "cboOptionType"
         Me.cboOptionType.OrderBy = Nothing
-        Me.cboOptionType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Values
+        Me.cboOptionType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOptionType.ReturnValue = Nothing
         Me.cboOptionType.RowsPerPage = 0
         Me.cboOptionType.SetQuerry = Nothing
@@ -2138,7 +2138,7 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtDesc
         '
-        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.NoType
+        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDesc.Location = New System.Drawing.Point(104, 79)
         Me.txtDesc.MaxLength = 100
         Me.txtDesc.Name = "txtDesc"
@@ -2158,7 +2158,7 @@ Partial Class Trx_CFReconWorkingTool
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.NoType
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(104, 55)
         Me.txtCode.MaxLength = 20
         Me.txtCode.Name = "txtCode"

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_CF_SubGroupAcqDisp
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -151,7 +151,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.TextBox
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -187,7 +187,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.TextBox
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -196,7 +196,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Extend
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -270,7 +270,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         Me.cboType.assemblyName = ""
         Me.cboType.BackColor = System.Drawing.Color.Transparent
         Me.cboType.ConnectionString = Nothing
-        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.TextBox
+        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboType.DecimalPoint = 0
         Me.cboType.IncludeField = Nothing
         Me.cboType.IncludeID = False
@@ -302,7 +302,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         '
         Me.txtNetAmount.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtNetAmount.BackColor = System.Drawing.Color.White
-        Me.txtNetAmount.DataType = DrateTix.FMerge_NumberBox.intDataType.FloatingPoint
+        Me.txtNetAmount.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtNetAmount.DecimalPoint = 13
         Me.txtNetAmount.Enabled = False
         Me.txtNetAmount.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -317,7 +317,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         'numClosingRate
         '
         Me.numClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.FloatingPoint
+        Me.numClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numClosingRate.DecimalPoint = 13
         Me.numClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numClosingRate.Location = New System.Drawing.Point(514, 86)
@@ -330,7 +330,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         '
         'numClosingDesc
         '
-        Me.numClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numClosingDesc.Enabled = False
         Me.numClosingDesc.Location = New System.Drawing.Point(363, 87)
         Me.numClosingDesc.Name = "numClosingDesc"
@@ -341,7 +341,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         '
         'numClosingCode
         '
-        Me.numClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numClosingCode.Enabled = False
         Me.numClosingCode.Location = New System.Drawing.Point(283, 87)
         Me.numClosingCode.Name = "numClosingCode"
@@ -353,7 +353,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         'numAddAvrRate
         '
         Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.FloatingPoint
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddAvrRate.Location = New System.Drawing.Point(862, 68)
@@ -366,7 +366,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         '
         'numAddAvrDesc
         '
-        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrDesc.Enabled = False
         Me.numAddAvrDesc.Location = New System.Drawing.Point(711, 68)
         Me.numAddAvrDesc.Name = "numAddAvrDesc"
@@ -377,7 +377,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         '
         'numAddAvrCode
         '
-        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrCode.Enabled = False
         Me.numAddAvrCode.Location = New System.Drawing.Point(644, 68)
         Me.numAddAvrCode.Name = "numAddAvrCode"
@@ -390,7 +390,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         '
         Me.txtNetDeCre.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtNetDeCre.BackColor = System.Drawing.Color.White
-        Me.txtNetDeCre.DataType = DrateTix.FMerge_NumberBox.intDataType.FloatingPoint
+        Me.txtNetDeCre.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtNetDeCre.DecimalPoint = 13
         Me.txtNetDeCre.Enabled = False
         Me.txtNetDeCre.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -430,7 +430,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         Me.cboVarCOACode.assemblyName = ""
         Me.cboVarCOACode.BackColor = System.Drawing.Color.Transparent
         Me.cboVarCOACode.ConnectionString = Nothing
-        Me.cboVarCOACode.DataType = DrateTix.FMerge_LookUp.intDataType.TextBox
+        Me.cboVarCOACode.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboVarCOACode.DecimalPoint = 0
         Me.cboVarCOACode.IncludeField = Nothing
         Me.cboVarCOACode.IncludeID = False
@@ -452,7 +452,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         '
         Me.txtVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtVariance.BackColor = System.Drawing.Color.White
-        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.FloatingPoint
+        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtVariance.DecimalPoint = 13
         Me.txtVariance.Enabled = False
         Me.txtVariance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -468,7 +468,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         '
         Me.txtTotalDeCre.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtTotalDeCre.BackColor = System.Drawing.Color.White
-        Me.txtTotalDeCre.DataType = DrateTix.FMerge_NumberBox.intDataType.FloatingPoint
+        Me.txtTotalDeCre.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalDeCre.DecimalPoint = 13
         Me.txtTotalDeCre.Enabled = False
         Me.txtTotalDeCre.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -484,7 +484,7 @@ Partial Class Trx_CF_SubGroupAcqDisp
         '
         Me.txtTotalAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtTotalAmt.BackColor = System.Drawing.Color.White
-        Me.txtTotalAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.FloatingPoint
+        Me.txtTotalAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalAmt.DecimalPoint = 13
         Me.txtTotalAmt.Enabled = False
         Me.txtTotalAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

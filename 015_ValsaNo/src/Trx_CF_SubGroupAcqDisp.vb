@@ -8,7 +8,7 @@ Imports DrateTix
 ''' </summary>
 Public Class Trx_CF_SubGroupAcqDisp
 
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
     Private pclsTrxCFSubGroupAcqDisp As New clsTrxCFSubGroupAcqDisp
     Private iClickTime As Integer
     Private sFinCode As String

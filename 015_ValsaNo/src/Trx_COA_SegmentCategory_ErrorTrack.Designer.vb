@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_COA_SegmentCategory_ErrorTrack
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -127,7 +127,7 @@ Partial Class Trx_COA_SegmentCategory_ErrorTrack
         Me.cboLevelOne.assemblyName = Nothing
         Me.cboLevelOne.BackColor = System.Drawing.Color.Transparent
         Me.cboLevelOne.ConnectionString = Nothing
-        Me.cboLevelOne.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboLevelOne.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevelOne.DecimalPoint = 0
         Me.cboLevelOne.IncludeField = Nothing
         Me.cboLevelOne.IncludeID = False
@@ -136,7 +136,7 @@ Partial Class Trx_COA_SegmentCategory_ErrorTrack
         Me.cboLevelOne.MaxLength = Nothing
         Me.cboLevelOne.Name = "cboLevelOne"
         Me.cboLevelOne.OrderBy = Nothing
-        Me.cboLevelOne.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.View
+        Me.cboLevelOne.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevelOne.ReturnValue = Nothing
         Me.cboLevelOne.RowsPerPage = 0
         Me.cboLevelOne.SetQuerry = Nothing

@@ -1,5 +1,5 @@
 Partial Class Trx_CashFlow_Extra_Entry
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents lblEntity As System.Windows.Forms.Label
     Friend WithEvents cboEntity As DrateTix.FMerge_LookUp

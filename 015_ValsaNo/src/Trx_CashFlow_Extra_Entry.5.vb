@@ -11,7 +11,7 @@ Imports RalviRel.clsDefaultValue
 #End Region
 
 Partial Public Class Trx_CashFlow_Extra_Entry
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Declaratation"
 

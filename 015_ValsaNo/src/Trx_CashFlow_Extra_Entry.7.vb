@@ -3,7 +3,7 @@ Imports RalviRel
 Imports FMergeBusiness.clsExtended
 
 Partial Public Class Trx_CashFlow_Extra_Entry
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Private Sub btnRate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRate.Click
 

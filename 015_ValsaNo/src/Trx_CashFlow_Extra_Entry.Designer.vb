@@ -1,5 +1,5 @@
 Partial Class Trx_CashFlow_Extra_Entry
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -174,7 +174,7 @@ Partial Class Trx_CashFlow_Extra_Entry
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.SringType
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -183,7 +183,7 @@ Partial Class Trx_CashFlow_Extra_Entry
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SimpleQuerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -210,7 +210,7 @@ Partial Class Trx_CashFlow_Extra_Entry
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.SringType
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -219,7 +219,7 @@ Partial Class Trx_CashFlow_Extra_Entry
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ComplexQuerry
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -292,8 +292,8 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'txtCFMvGroupTotal
         '
-        Me.txtCFMvGroupTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.SignNegative
-        Me.txtCFMvGroupTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.SringType
+        Me.txtCFMvGroupTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFMvGroupTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFMvGroupTotal.DecimalPoint = 0
         Me.txtCFMvGroupTotal.Enabled = False
         Me.txtCFMvGroupTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -379,8 +379,8 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'txtCFMvEntityTotal
         '
-        Me.txtCFMvEntityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.SignNegative
-        Me.txtCFMvEntityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.SringType
+        Me.txtCFMvEntityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFMvEntityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFMvEntityTotal.DecimalPoint = 0
         Me.txtCFMvEntityTotal.Enabled = False
         Me.txtCFMvEntityTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -466,8 +466,8 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'txtCFTrfGroupTotal
         '
-        Me.txtCFTrfGroupTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.SignNegative
-        Me.txtCFTrfGroupTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.SringType
+        Me.txtCFTrfGroupTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFTrfGroupTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFTrfGroupTotal.DecimalPoint = 0
         Me.txtCFTrfGroupTotal.Enabled = False
         Me.txtCFTrfGroupTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -553,8 +553,8 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'txtCFTrfEntityTotal
         '
-        Me.txtCFTrfEntityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.SignNegative
-        Me.txtCFTrfEntityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.SringType
+        Me.txtCFTrfEntityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFTrfEntityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFTrfEntityTotal.DecimalPoint = 0
         Me.txtCFTrfEntityTotal.Enabled = False
         Me.txtCFTrfEntityTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -641,8 +641,8 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'txtManualLocalForexGroupTotal
         '
-        Me.txtManualLocalForexGroupTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.SignNegative
-        Me.txtManualLocalForexGroupTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.SringType
+        Me.txtManualLocalForexGroupTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtManualLocalForexGroupTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtManualLocalForexGroupTotal.DecimalPoint = 0
         Me.txtManualLocalForexGroupTotal.Enabled = False
         Me.txtManualLocalForexGroupTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -656,8 +656,8 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'txtManualForexGroupTotal
         '
-        Me.txtManualForexGroupTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.SignNegative
-        Me.txtManualForexGroupTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.SringType
+        Me.txtManualForexGroupTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtManualForexGroupTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtManualForexGroupTotal.DecimalPoint = 0
         Me.txtManualForexGroupTotal.Enabled = False
         Me.txtManualForexGroupTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -744,8 +744,8 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'txtManualLocalForexEntityTotal
         '
-        Me.txtManualLocalForexEntityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.SignNegative
-        Me.txtManualLocalForexEntityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.SringType
+        Me.txtManualLocalForexEntityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtManualLocalForexEntityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtManualLocalForexEntityTotal.DecimalPoint = 0
         Me.txtManualLocalForexEntityTotal.Enabled = False
         Me.txtManualLocalForexEntityTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -759,8 +759,8 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'txtManualForexEntityTotal
         '
-        Me.txtManualForexEntityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.SignNegative
-        Me.txtManualForexEntityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.SringType
+        Me.txtManualForexEntityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtManualForexEntityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtManualForexEntityTotal.DecimalPoint = 0
         Me.txtManualForexEntityTotal.Enabled = False
         Me.txtManualForexEntityTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -830,9 +830,9 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'numAddAvrRate
         '
-        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Sign
+        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numAddAvrRate.BackColor = System.Drawing.Color.White
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.NumericType
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
         Me.numAddAvrRate.Enabled = False
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -846,7 +846,7 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'numAddAvrDesc
         '
-        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.SringType
+        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrDesc.Enabled = False
         Me.numAddAvrDesc.Location = New System.Drawing.Point(153, 62)
         Me.numAddAvrDesc.Name = "numAddAvrDesc"
@@ -857,7 +857,7 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'numAddAvrCode
         '
-        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.SringType
+        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrCode.Enabled = False
         Me.numAddAvrCode.Location = New System.Drawing.Point(86, 61)
         Me.numAddAvrCode.Name = "numAddAvrCode"
@@ -907,9 +907,9 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'numAddCloRate
         '
-        Me.numAddCloRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Sign
+        Me.numAddCloRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numAddCloRate.BackColor = System.Drawing.Color.White
-        Me.numAddCloRate.DataType = DrateTix.FMerge_NumberBox.intDataType.NumericType
+        Me.numAddCloRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddCloRate.DecimalPoint = 13
         Me.numAddCloRate.Enabled = False
         Me.numAddCloRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -923,7 +923,7 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'numAddCloDesc
         '
-        Me.numAddCloDesc.DataType = DrateTix.FMerge_TextBox.intDataType.SringType
+        Me.numAddCloDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddCloDesc.Enabled = False
         Me.numAddCloDesc.Location = New System.Drawing.Point(251, 63)
         Me.numAddCloDesc.Name = "numAddCloDesc"
@@ -934,7 +934,7 @@ Partial Class Trx_CashFlow_Extra_Entry
         '
         'numAddCloCode
         '
-        Me.numAddCloCode.DataType = DrateTix.FMerge_TextBox.intDataType.SringType
+        Me.numAddCloCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddCloCode.Enabled = False
         Me.numAddCloCode.Location = New System.Drawing.Point(349, 63)
         Me.numAddCloCode.Name = "numAddCloCode"

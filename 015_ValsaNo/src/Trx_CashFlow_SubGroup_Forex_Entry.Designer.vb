@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_CashFlow_SubGroup_Forex_Entry
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -154,7 +154,7 @@ Partial Class Trx_CashFlow_SubGroup_Forex_Entry
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text_Value
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -163,7 +163,7 @@ Partial Class Trx_CashFlow_SubGroup_Forex_Entry
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -190,7 +190,7 @@ Partial Class Trx_CashFlow_SubGroup_Forex_Entry
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text_Value
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -199,7 +199,7 @@ Partial Class Trx_CashFlow_SubGroup_Forex_Entry
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -279,9 +279,9 @@ Partial Class Trx_CashFlow_SubGroup_Forex_Entry
         '
         'txtCFSubGroupForex
         '
-        Me.txtCFSubGroupForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtCFSubGroupForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtCFSubGroupForex.BackColor = System.Drawing.Color.White
-        Me.txtCFSubGroupForex.DataType = DrateTix.FMerge_NumberBox.intDataType.number
+        Me.txtCFSubGroupForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFSubGroupForex.DecimalPoint = 13
         Me.txtCFSubGroupForex.Enabled = False
         Me.txtCFSubGroupForex.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -367,9 +367,9 @@ Partial Class Trx_CashFlow_SubGroup_Forex_Entry
         '
         'txtTotalNCIAcqDispEx
         '
-        Me.txtTotalNCIAcqDispEx.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtTotalNCIAcqDispEx.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtTotalNCIAcqDispEx.BackColor = System.Drawing.Color.White
-        Me.txtTotalNCIAcqDispEx.DataType = DrateTix.FMerge_NumberBox.intDataType.number
+        Me.txtTotalNCIAcqDispEx.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalNCIAcqDispEx.DecimalPoint = 13
         Me.txtTotalNCIAcqDispEx.Enabled = False
         Me.txtTotalNCIAcqDispEx.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -465,9 +465,9 @@ Partial Class Trx_CashFlow_SubGroup_Forex_Entry
         '
         'txtTotalNCIAcqDispOther
         '
-        Me.txtTotalNCIAcqDispOther.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtTotalNCIAcqDispOther.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtTotalNCIAcqDispOther.BackColor = System.Drawing.Color.White
-        Me.txtTotalNCIAcqDispOther.DataType = DrateTix.FMerge_NumberBox.intDataType.number
+        Me.txtTotalNCIAcqDispOther.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalNCIAcqDispOther.DecimalPoint = 13
         Me.txtTotalNCIAcqDispOther.Enabled = False
         Me.txtTotalNCIAcqDispOther.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -517,8 +517,8 @@ Partial Class Trx_CashFlow_SubGroup_Forex_Entry
         '
         'numAddAvrRate
         '
-        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.number
+        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddAvrRate.Location = New System.Drawing.Point(718, 84)
@@ -531,7 +531,7 @@ Partial Class Trx_CashFlow_SubGroup_Forex_Entry
         '
         'numAddAvrDesc
         '
-        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrDesc.Enabled = False
         Me.numAddAvrDesc.Location = New System.Drawing.Point(567, 84)
         Me.numAddAvrDesc.Name = "numAddAvrDesc"
@@ -542,7 +542,7 @@ Partial Class Trx_CashFlow_SubGroup_Forex_Entry
         '
         'numAddAvrCode
         '
-        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrCode.Enabled = False
         Me.numAddAvrCode.Location = New System.Drawing.Point(500, 84)
         Me.numAddAvrCode.Name = "numAddAvrCode"
@@ -553,8 +553,8 @@ Partial Class Trx_CashFlow_SubGroup_Forex_Entry
         '
         'numClosingRate
         '
-        Me.numClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.numClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.number
+        Me.numClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numClosingRate.DecimalPoint = 13
         Me.numClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numClosingRate.Location = New System.Drawing.Point(718, 57)
@@ -567,7 +567,7 @@ Partial Class Trx_CashFlow_SubGroup_Forex_Entry
         '
         'numClosingDesc
         '
-        Me.numClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numClosingDesc.Enabled = False
         Me.numClosingDesc.Location = New System.Drawing.Point(567, 58)
         Me.numClosingDesc.Name = "numClosingDesc"
@@ -578,7 +578,7 @@ Partial Class Trx_CashFlow_SubGroup_Forex_Entry
         '
         'numClosingCode
         '
-        Me.numClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numClosingCode.Enabled = False
         Me.numClosingCode.Location = New System.Drawing.Point(500, 58)
         Me.numClosingCode.Name = "numClosingCode"

@@ -80,7 +80,7 @@ Partial Class Trx_Common_COAReferenceList
         '
         'txtTBDesc
         '
-        Me.txtTBDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtTBDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTBDesc.Enabled = False
         Me.txtTBDesc.Location = New System.Drawing.Point(500, 59)
         Me.txtTBDesc.Name = "txtTBDesc"
@@ -90,7 +90,7 @@ Partial Class Trx_Common_COAReferenceList
         '
         'txtTBCode
         '
-        Me.txtTBCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtTBCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTBCode.Enabled = False
         Me.txtTBCode.Location = New System.Drawing.Point(122, 59)
         Me.txtTBCode.Name = "txtTBCode"
@@ -139,7 +139,7 @@ Partial Class Trx_Common_COAReferenceList
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -207,7 +207,7 @@ Partial Class Trx_Common_COAReferenceList
         '
         'txtSearchCriteria
         '
-        Me.txtSearchCriteria.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtSearchCriteria.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtSearchCriteria.Location = New System.Drawing.Point(180, 135)
         Me.txtSearchCriteria.Name = "txtSearchCriteria"
         Me.txtSearchCriteria.Size = New System.Drawing.Size(255, 20)

@@ -92,7 +92,7 @@ Partial Class Trx_Common_Note
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.SystemColors.Window
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.StringDataType
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Enabled = False
         Me.txtDescription.Location = New System.Drawing.Point(193, 84)
         Me.txtDescription.MaxLength = 100
@@ -116,7 +116,7 @@ Partial Class Trx_Common_Note
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.SystemColors.Window
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.StringDataType
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Enabled = False
         Me.txtCode.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtCode.Location = New System.Drawing.Point(193, 56)
@@ -151,7 +151,7 @@ Partial Class Trx_Common_Note
         '
         'txtComment
         '
-        Me.txtComment.DataType = DrateTix.FMerge_TextBox.intDataType.StringDataType
+        Me.txtComment.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtComment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtComment.Location = New System.Drawing.Point(190, 113)
         Me.txtComment.MaxLength = 250

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_Compare_DeleteCOA_Batch
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -188,7 +188,7 @@ Partial Class Trx_Compare_DeleteCOA_Batch
         Me.cboVersion.assemblyName = ""
         Me.cboVersion.BackColor = System.Drawing.Color.Transparent
         Me.cboVersion.ConnectionString = Nothing
-        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.StrData
+        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboVersion.DecimalPoint = 0
         Me.cboVersion.IncludeField = Nothing
         Me.cboVersion.IncludeID = False
@@ -197,7 +197,7 @@ Partial Class Trx_Compare_DeleteCOA_Batch
         Me.cboVersion.MaxLength = Nothing
         Me.cboVersion.Name = "cboVersion"
         Me.cboVersion.OrderBy = Nothing
-        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboVersion.ReturnValue = Nothing
         Me.cboVersion.RowsPerPage = 0
         Me.cboVersion.SetQuerry = Nothing
@@ -234,7 +234,7 @@ Partial Class Trx_Compare_DeleteCOA_Batch
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.StrData
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -243,7 +243,7 @@ Partial Class Trx_Compare_DeleteCOA_Batch
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing

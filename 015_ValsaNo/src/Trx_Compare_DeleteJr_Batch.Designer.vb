@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_Compare_DeleteJr_Batch
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -178,7 +178,7 @@ Partial Class Trx_Compare_DeleteJr_Batch
         Me.cboYear.assemblyName = "ObreRix"
         Me.cboYear.BackColor = System.Drawing.Color.Transparent
         Me.cboYear.ConnectionString = Nothing
-        Me.cboYear.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboYear.DecimalPoint = 0
         Me.cboYear.Enabled = False
         Me.cboYear.IncludeField = Nothing
@@ -188,7 +188,7 @@ Partial Class Trx_Compare_DeleteJr_Batch
         Me.cboYear.MaxLength = Nothing
         Me.cboYear.Name = "cboYear"
         Me.cboYear.OrderBy = Nothing
-        Me.cboYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboYear.ReturnValue = Nothing
         Me.cboYear.RowsPerPage = 0
         Me.cboYear.SetQuerry = Nothing
@@ -215,7 +215,7 @@ Partial Class Trx_Compare_DeleteJr_Batch
         Me.cboVersion.assemblyName = ""
         Me.cboVersion.BackColor = System.Drawing.Color.Transparent
         Me.cboVersion.ConnectionString = Nothing
-        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboVersion.DecimalPoint = 0
         Me.cboVersion.IncludeField = Nothing
         Me.cboVersion.IncludeID = False
@@ -224,7 +224,7 @@ Partial Class Trx_Compare_DeleteJr_Batch
         Me.cboVersion.MaxLength = Nothing
         Me.cboVersion.Name = "cboVersion"
         Me.cboVersion.OrderBy = Nothing
-        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboVersion.ReturnValue = Nothing
         Me.cboVersion.RowsPerPage = 0
         Me.cboVersion.SetQuerry = Nothing
@@ -261,7 +261,7 @@ Partial Class Trx_Compare_DeleteJr_Batch
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -270,7 +270,7 @@ Partial Class Trx_Compare_DeleteJr_Batch
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -297,7 +297,7 @@ Partial Class Trx_Compare_DeleteJr_Batch
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -306,7 +306,7 @@ Partial Class Trx_Compare_DeleteJr_Batch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing

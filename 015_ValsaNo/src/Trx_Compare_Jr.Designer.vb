@@ -69,7 +69,7 @@ Partial Class Trx_Compare_Jr
         'txtVariance
         '
         Me.txtVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Numerical
+        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtVariance.DecimalPoint = 0
         Me.txtVariance.Enabled = False
         Me.txtVariance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -83,7 +83,7 @@ Partial Class Trx_Compare_Jr
         'txtTotalCredit
         '
         Me.txtTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Numerical
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalCredit.DecimalPoint = 0
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -97,7 +97,7 @@ Partial Class Trx_Compare_Jr
         'txtTotalDebit
         '
         Me.txtTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Numerical
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalDebit.DecimalPoint = 0
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

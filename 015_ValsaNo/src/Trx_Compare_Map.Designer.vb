@@ -122,7 +122,7 @@ Partial Class Trx_Compare_Map
         Me.cboLevel4.assemblyName = ""
         Me.cboLevel4.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel4.ConnectionString = Nothing
-        Me.cboLevel4.DataType = DrateTix.FMerge_LookUp.intDataType.Automatic
+        Me.cboLevel4.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel4.DecimalPoint = 0
         Me.cboLevel4.IncludeField = Nothing
         Me.cboLevel4.IncludeID = False
@@ -131,7 +131,7 @@ Partial Class Trx_Compare_Map
         Me.cboLevel4.MaxLength = Nothing
         Me.cboLevel4.Name = "cboLevel4"
         Me.cboLevel4.OrderBy = Nothing
-        Me.cboLevel4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Specifies
+        Me.cboLevel4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel4.ReturnValue = Nothing
         Me.cboLevel4.RowsPerPage = 0
         Me.cboLevel4.SetQuerry = Nothing
@@ -173,7 +173,7 @@ Partial Class Trx_Compare_Map
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.Automatic
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Enabled = False
         Me.txtCode.Location = New System.Drawing.Point(206, 61)
         Me.txtCode.MaxLength = 20

@@ -1,5 +1,5 @@
 Partial Class Trx_Compare_Tool
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents chkL3ExpectedValue As System.Windows.Forms.CheckBox
     Friend WithEvents chkL3NetVar As System.Windows.Forms.CheckBox

@@ -2,7 +2,7 @@ Imports FMergeBusiness
 Imports RalviRel
 
 Partial Public Class Trx_Compare_Tool
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Declare"
 

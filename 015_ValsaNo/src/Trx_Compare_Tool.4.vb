@@ -2,7 +2,7 @@ Imports FMergeBusiness.clsData, FMergeBusiness.clsExtended, ValsaNo.Trx_FMergeCo
 Imports DrateTix, System.Data, System.Math
 
 Partial Public Class Trx_Compare_Tool
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Private Sub dgvLevel3_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvLevel3.CellClick
         Dim frmTRXNote As Trx_Common_Note

@@ -7,7 +7,7 @@ Imports DrateTix.DrateTix
 #End Region
 
 Partial Public Class Trx_Compare_Tool
-    Inherits FMergeBusiness.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Declarations"
 

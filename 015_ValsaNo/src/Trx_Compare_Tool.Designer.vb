@@ -1,5 +1,5 @@
 Partial Class Trx_Compare_Tool
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -225,7 +225,7 @@ Partial Class Trx_Compare_Tool
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.string
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -234,7 +234,7 @@ Partial Class Trx_Compare_Tool
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.normal
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -261,7 +261,7 @@ Partial Class Trx_Compare_Tool
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.string
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -270,7 +270,7 @@ Partial Class Trx_Compare_Tool
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TicketListing
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -357,8 +357,8 @@ Partial Class Trx_Compare_Tool
         '
         'txtTBNet
         '
-        Me.txtTBNet.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negativeForAll
-        Me.txtTBNet.DataType = DrateTix.FMerge_NumberBox.intDataType.fourDecimal
+        Me.txtTBNet.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTBNet.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBNet.DecimalPoint = 0
         Me.txtTBNet.Enabled = False
         Me.txtTBNet.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -372,8 +372,8 @@ Partial Class Trx_Compare_Tool
         '
         'txtTBCredit
         '
-        Me.txtTBCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negativeForAll
-        Me.txtTBCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.fourDecimal
+        Me.txtTBCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTBCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBCredit.DecimalPoint = 0
         Me.txtTBCredit.Enabled = False
         Me.txtTBCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -396,8 +396,8 @@ Partial Class Trx_Compare_Tool
         '
         'txtTBDebit
         '
-        Me.txtTBDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negativeForAll
-        Me.txtTBDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.fourDecimal
+        Me.txtTBDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTBDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBDebit.DecimalPoint = 0
         Me.txtTBDebit.Enabled = False
         Me.txtTBDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -521,7 +521,7 @@ Partial Class Trx_Compare_Tool
         Me.cboMappingSort.assemblyName = ""
         Me.cboMappingSort.BackColor = System.Drawing.Color.Transparent
         Me.cboMappingSort.ConnectionString = Nothing
-        Me.cboMappingSort.DataType = DrateTix.FMerge_LookUp.intDataType.string
+        Me.cboMappingSort.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMappingSort.DecimalPoint = 0
         Me.cboMappingSort.IncludeField = Nothing
         Me.cboMappingSort.IncludeID = False
@@ -530,7 +530,7 @@ Partial Class Trx_Compare_Tool
         Me.cboMappingSort.MaxLength = Nothing
         Me.cboMappingSort.Name = "cboMappingSort"
         Me.cboMappingSort.OrderBy = Nothing
-        Me.cboMappingSort.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.normal
+        Me.cboMappingSort.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMappingSort.ReturnValue = Nothing
         Me.cboMappingSort.RowsPerPage = 0
         Me.cboMappingSort.SetQuerry = Nothing
@@ -669,8 +669,8 @@ Partial Class Trx_Compare_Tool
         '
         'txtLevel2Total
         '
-        Me.txtLevel2Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negativeForAll
-        Me.txtLevel2Total.DataType = DrateTix.FMerge_NumberBox.intDataType.fourDecimal
+        Me.txtLevel2Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtLevel2Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtLevel2Total.DecimalPoint = 0
         Me.txtLevel2Total.Enabled = False
         Me.txtLevel2Total.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -853,8 +853,8 @@ Partial Class Trx_Compare_Tool
         '
         'txtLevel3Total
         '
-        Me.txtLevel3Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negativeForAll
-        Me.txtLevel3Total.DataType = DrateTix.FMerge_NumberBox.intDataType.fourDecimal
+        Me.txtLevel3Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtLevel3Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtLevel3Total.DecimalPoint = 0
         Me.txtLevel3Total.Enabled = False
         Me.txtLevel3Total.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1019,8 +1019,8 @@ Partial Class Trx_Compare_Tool
         '
         'txtLevel4Total
         '
-        Me.txtLevel4Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negativeForAll
-        Me.txtLevel4Total.DataType = DrateTix.FMerge_NumberBox.intDataType.fourDecimal
+        Me.txtLevel4Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtLevel4Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtLevel4Total.DecimalPoint = 0
         Me.txtLevel4Total.Enabled = False
         Me.txtLevel4Total.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1211,7 +1211,7 @@ Partial Class Trx_Compare_Tool
         Me.cboRedunLevel4.assemblyName = ""
         Me.cboRedunLevel4.BackColor = System.Drawing.Color.Transparent
         Me.cboRedunLevel4.ConnectionString = Nothing
-        Me.cboRedunLevel4.DataType = DrateTix.FMerge_LookUp.intDataType.string
+        Me.cboRedunLevel4.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRedunLevel4.DecimalPoint = 0
         Me.cboRedunLevel4.Enabled = False
         Me.cboRedunLevel4.IncludeField = Nothing
@@ -1221,7 +1221,7 @@ Partial Class Trx_Compare_Tool
         Me.cboRedunLevel4.MaxLength = Nothing
         Me.cboRedunLevel4.Name = "cboRedunLevel4"
         Me.cboRedunLevel4.OrderBy = Nothing
-        Me.cboRedunLevel4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.normal
+        Me.cboRedunLevel4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRedunLevel4.ReturnValue = Nothing
         Me.cboRedunLevel4.RowsPerPage = 0
         Me.cboRedunLevel4.SetQuerry = Nothing
@@ -1251,8 +1251,8 @@ Partial Class Trx_Compare_Tool
         '
         'txtSingleL4NetVar
         '
-        Me.txtSingleL4NetVar.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negativeForAll
-        Me.txtSingleL4NetVar.DataType = DrateTix.FMerge_NumberBox.intDataType.fourDecimal
+        Me.txtSingleL4NetVar.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSingleL4NetVar.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSingleL4NetVar.DecimalPoint = 0
         Me.txtSingleL4NetVar.Enabled = False
         Me.txtSingleL4NetVar.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1276,8 +1276,8 @@ Partial Class Trx_Compare_Tool
         '
         'txtSingleL4Adj
         '
-        Me.txtSingleL4Adj.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negativeForAll
-        Me.txtSingleL4Adj.DataType = DrateTix.FMerge_NumberBox.intDataType.fourDecimal
+        Me.txtSingleL4Adj.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSingleL4Adj.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSingleL4Adj.DecimalPoint = 0
         Me.txtSingleL4Adj.Enabled = False
         Me.txtSingleL4Adj.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1301,8 +1301,8 @@ Partial Class Trx_Compare_Tool
         '
         'txtSingleL4Var
         '
-        Me.txtSingleL4Var.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negativeForAll
-        Me.txtSingleL4Var.DataType = DrateTix.FMerge_NumberBox.intDataType.fourDecimal
+        Me.txtSingleL4Var.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSingleL4Var.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSingleL4Var.DecimalPoint = 0
         Me.txtSingleL4Var.Enabled = False
         Me.txtSingleL4Var.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1326,8 +1326,8 @@ Partial Class Trx_Compare_Tool
         '
         'txtSingleL4ExpResult
         '
-        Me.txtSingleL4ExpResult.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negativeForAll
-        Me.txtSingleL4ExpResult.DataType = DrateTix.FMerge_NumberBox.intDataType.fourDecimal
+        Me.txtSingleL4ExpResult.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSingleL4ExpResult.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSingleL4ExpResult.DecimalPoint = 0
         Me.txtSingleL4ExpResult.Enabled = False
         Me.txtSingleL4ExpResult.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1351,8 +1351,8 @@ Partial Class Trx_Compare_Tool
         '
         'txtSingleL4MapAmt
         '
-        Me.txtSingleL4MapAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negativeForAll
-        Me.txtSingleL4MapAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.fourDecimal
+        Me.txtSingleL4MapAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSingleL4MapAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSingleL4MapAmt.DecimalPoint = 0
         Me.txtSingleL4MapAmt.Enabled = False
         Me.txtSingleL4MapAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1376,8 +1376,8 @@ Partial Class Trx_Compare_Tool
         '
         'txtSingleL4TotalMappedAmt
         '
-        Me.txtSingleL4TotalMappedAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negativeForAll
-        Me.txtSingleL4TotalMappedAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.fourDecimal
+        Me.txtSingleL4TotalMappedAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSingleL4TotalMappedAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSingleL4TotalMappedAmt.DecimalPoint = 0
         Me.txtSingleL4TotalMappedAmt.Enabled = False
         Me.txtSingleL4TotalMappedAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1391,8 +1391,8 @@ Partial Class Trx_Compare_Tool
         '
         'txtSingleL4TotalTBAmt
         '
-        Me.txtSingleL4TotalTBAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negativeForAll
-        Me.txtSingleL4TotalTBAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.fourDecimal
+        Me.txtSingleL4TotalTBAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtSingleL4TotalTBAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSingleL4TotalTBAmt.DecimalPoint = 0
         Me.txtSingleL4TotalTBAmt.Enabled = False
         Me.txtSingleL4TotalTBAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1433,7 +1433,7 @@ Partial Class Trx_Compare_Tool
         Me.cboSubCat.assemblyName = ""
         Me.cboSubCat.BackColor = System.Drawing.Color.Transparent
         Me.cboSubCat.ConnectionString = Nothing
-        Me.cboSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.string
+        Me.cboSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSubCat.DecimalPoint = 0
         Me.cboSubCat.Enabled = False
         Me.cboSubCat.IncludeField = Nothing
@@ -1443,7 +1443,7 @@ Partial Class Trx_Compare_Tool
         Me.cboSubCat.MaxLength = Nothing
         Me.cboSubCat.Name = "cboSubCat"
         Me.cboSubCat.OrderBy = Nothing
-        Me.cboSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.normal
+        Me.cboSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSubCat.ReturnValue = Nothing
         Me.cboSubCat.RowsPerPage = 0
         Me.cboSubCat.SetQuerry = Nothing
@@ -1470,7 +1470,7 @@ Partial Class Trx_Compare_Tool
         Me.cboMainCat.assemblyName = ""
         Me.cboMainCat.BackColor = System.Drawing.Color.Transparent
         Me.cboMainCat.ConnectionString = Nothing
-        Me.cboMainCat.DataType = DrateTix.FMerge_LookUp.intDataType.string
+        Me.cboMainCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMainCat.DecimalPoint = 0
         Me.cboMainCat.IncludeField = Nothing
         Me.cboMainCat.IncludeID = False
@@ -1479,7 +1479,7 @@ Partial Class Trx_Compare_Tool
         Me.cboMainCat.MaxLength = Nothing
         Me.cboMainCat.Name = "cboMainCat"
         Me.cboMainCat.OrderBy = Nothing
-        Me.cboMainCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.normal
+        Me.cboMainCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMainCat.ReturnValue = Nothing
         Me.cboMainCat.RowsPerPage = 0
         Me.cboMainCat.SetQuerry = Nothing
@@ -1506,7 +1506,7 @@ Partial Class Trx_Compare_Tool
         Me.cboFilterLevel4.assemblyName = ""
         Me.cboFilterLevel4.BackColor = System.Drawing.Color.Transparent
         Me.cboFilterLevel4.ConnectionString = Nothing
-        Me.cboFilterLevel4.DataType = DrateTix.FMerge_LookUp.intDataType.string
+        Me.cboFilterLevel4.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFilterLevel4.DecimalPoint = 0
         Me.cboFilterLevel4.IncludeField = Nothing
         Me.cboFilterLevel4.IncludeID = False
@@ -1515,7 +1515,7 @@ Partial Class Trx_Compare_Tool
         Me.cboFilterLevel4.MaxLength = Nothing
         Me.cboFilterLevel4.Name = "cboFilterLevel4"
         Me.cboFilterLevel4.OrderBy = Nothing
-        Me.cboFilterLevel4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.normal
+        Me.cboFilterLevel4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFilterLevel4.ReturnValue = Nothing
         Me.cboFilterLevel4.RowsPerPage = 0
         Me.cboFilterLevel4.SetQuerry = Nothing
@@ -1616,7 +1616,7 @@ Partial Class Trx_Compare_Tool
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.string
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(363, 54)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -1637,7 +1637,7 @@ Partial Class Trx_Compare_Tool
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.string
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtCode.Location = New System.Drawing.Point(86, 54)
         Me.txtCode.MaxLength = 20
@@ -1664,7 +1664,7 @@ Partial Class Trx_Compare_Tool
         Me.cboVersion.assemblyName = ""
         Me.cboVersion.BackColor = System.Drawing.Color.Transparent
         Me.cboVersion.ConnectionString = Nothing
-        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.string
+        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboVersion.DecimalPoint = 0
         Me.cboVersion.IncludeField = Nothing
         Me.cboVersion.IncludeID = False
@@ -1673,7 +1673,7 @@ Partial Class Trx_Compare_Tool
         Me.cboVersion.MaxLength = Nothing
         Me.cboVersion.Name = "cboVersion"
         Me.cboVersion.OrderBy = Nothing
-        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.normal
+        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboVersion.ReturnValue = Nothing
         Me.cboVersion.RowsPerPage = 0
         Me.cboVersion.SetQuerry = Nothing

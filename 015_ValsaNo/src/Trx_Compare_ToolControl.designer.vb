@@ -1,5 +1,5 @@
 Partial Class Trx_Compare_Tool
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents lblEntity As Windows.Forms.Label
     Friend WithEvents cboEntity As DrateTix.FMerge_LookUp

@@ -1,6 +1,6 @@
 #Region "Partial Class"
 Partial Public Class Trx_Compare_Tool
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Controls"
 #End Region

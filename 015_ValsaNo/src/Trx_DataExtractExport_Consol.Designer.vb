@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_DataExtractExport_Consol
-    Inherits ValsaNo.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -104,7 +104,7 @@ Partial Class Trx_DataExtractExport_Consol
         Me.cboRptGrpEntity2.assemblyName = Nothing
         Me.cboRptGrpEntity2.BackColor = System.Drawing.Color.Transparent
         Me.cboRptGrpEntity2.ConnectionString = Nothing
-        Me.cboRptGrpEntity2.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboRptGrpEntity2.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRptGrpEntity2.DecimalPoint = 0
         Me.cboRptGrpEntity2.IncludeField = Nothing
         Me.cboRptGrpEntity2.IncludeID = False
@@ -113,7 +113,7 @@ Partial Class Trx_DataExtractExport_Consol
         Me.cboRptGrpEntity2.MaxLength = Nothing
         Me.cboRptGrpEntity2.Name = "cboRptGrpEntity2"
         Me.cboRptGrpEntity2.OrderBy = Nothing
-        Me.cboRptGrpEntity2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SetQuerry
+        Me.cboRptGrpEntity2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRptGrpEntity2.ReturnValue = Nothing
         Me.cboRptGrpEntity2.RowsPerPage = 0
         Me.cboRptGrpEntity2.SetQuerry = Nothing
@@ -130,7 +130,7 @@ Partial Class Trx_DataExtractExport_Consol
         Me.cboRptGrpEntity1.assemblyName = Nothing
         Me.cboRptGrpEntity1.BackColor = System.Drawing.Color.Transparent
         Me.cboRptGrpEntity1.ConnectionString = Nothing
-        Me.cboRptGrpEntity1.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboRptGrpEntity1.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRptGrpEntity1.DecimalPoint = 0
         Me.cboRptGrpEntity1.IncludeField = Nothing
         Me.cboRptGrpEntity1.IncludeID = False
@@ -139,7 +139,7 @@ Partial Class Trx_DataExtractExport_Consol
         Me.cboRptGrpEntity1.MaxLength = Nothing
         Me.cboRptGrpEntity1.Name = "cboRptGrpEntity1"
         Me.cboRptGrpEntity1.OrderBy = Nothing
-        Me.cboRptGrpEntity1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SetQuerry
+        Me.cboRptGrpEntity1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRptGrpEntity1.ReturnValue = Nothing
         Me.cboRptGrpEntity1.RowsPerPage = 0
         Me.cboRptGrpEntity1.SetQuerry = Nothing
@@ -178,7 +178,7 @@ Partial Class Trx_DataExtractExport_Consol
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -187,7 +187,7 @@ Partial Class Trx_DataExtractExport_Consol
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLStoreProcedure
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -243,7 +243,7 @@ Partial Class Trx_DataExtractExport_Consol
         'txtExportLocation
         '
         Me.txtExportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExportLocation.Enabled = False
         Me.txtExportLocation.Location = New System.Drawing.Point(170, 163)
         Me.txtExportLocation.Name = "txtExportLocation"
@@ -280,7 +280,7 @@ Partial Class Trx_DataExtractExport_Consol
         Me.cboTemplatePack.assemblyName = Nothing
         Me.cboTemplatePack.BackColor = System.Drawing.Color.Transparent
         Me.cboTemplatePack.ConnectionString = Nothing
-        Me.cboTemplatePack.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboTemplatePack.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTemplatePack.DecimalPoint = 0
         Me.cboTemplatePack.IncludeField = Nothing
         Me.cboTemplatePack.IncludeID = False
@@ -289,7 +289,7 @@ Partial Class Trx_DataExtractExport_Consol
         Me.cboTemplatePack.MaxLength = Nothing
         Me.cboTemplatePack.Name = "cboTemplatePack"
         Me.cboTemplatePack.OrderBy = Nothing
-        Me.cboTemplatePack.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SetQuerry
+        Me.cboTemplatePack.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTemplatePack.ReturnValue = Nothing
         Me.cboTemplatePack.RowsPerPage = 0
         Me.cboTemplatePack.SetQuerry = Nothing

@@ -116,7 +116,7 @@ Partial Class Trx_DataExtractExport_Consol_Other
         Me.cboRptGrpEntity2.assemblyName = Nothing
         Me.cboRptGrpEntity2.BackColor = System.Drawing.Color.Transparent
         Me.cboRptGrpEntity2.ConnectionString = Nothing
-        Me.cboRptGrpEntity2.DataType = DrateTix.FMerge_LookUp.intDataType.ALL
+        Me.cboRptGrpEntity2.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRptGrpEntity2.DecimalPoint = 0
         Me.cboRptGrpEntity2.IncludeField = Nothing
         Me.cboRptGrpEntity2.IncludeID = False
@@ -142,7 +142,7 @@ Partial Class Trx_DataExtractExport_Consol_Other
         Me.cboRptGrpEntity1.assemblyName = Nothing
         Me.cboRptGrpEntity1.BackColor = System.Drawing.Color.Transparent
         Me.cboRptGrpEntity1.ConnectionString = Nothing
-        Me.cboRptGrpEntity1.DataType = DrateTix.FMerge_LookUp.intDataType.ALL
+        Me.cboRptGrpEntity1.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRptGrpEntity1.DecimalPoint = 0
         Me.cboRptGrpEntity1.IncludeField = Nothing
         Me.cboRptGrpEntity1.IncludeID = False
@@ -190,7 +190,7 @@ Partial Class Trx_DataExtractExport_Consol_Other
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.ALL
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -199,7 +199,7 @@ Partial Class Trx_DataExtractExport_Consol_Other
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Enquiry
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -255,7 +255,7 @@ Partial Class Trx_DataExtractExport_Consol_Other
         'txtExportLocation
         '
         Me.txtExportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.text
+        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExportLocation.Enabled = False
         Me.txtExportLocation.Location = New System.Drawing.Point(208, 215)
         Me.txtExportLocation.Name = "txtExportLocation"
@@ -292,7 +292,7 @@ Partial Class Trx_DataExtractExport_Consol_Other
         Me.cboTemplatePack.assemblyName = Nothing
         Me.cboTemplatePack.BackColor = System.Drawing.Color.Transparent
         Me.cboTemplatePack.ConnectionString = Nothing
-        Me.cboTemplatePack.DataType = DrateTix.FMerge_LookUp.intDataType.ALL
+        Me.cboTemplatePack.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTemplatePack.DecimalPoint = 0
         Me.cboTemplatePack.IncludeField = Nothing
         Me.cboTemplatePack.IncludeID = False
@@ -382,7 +382,7 @@ Partial Class Trx_DataExtractExport_Consol_Other
         Me.cboBudgetRptGrpEntity2.assemblyName = Nothing
         Me.cboBudgetRptGrpEntity2.BackColor = System.Drawing.Color.Transparent
         Me.cboBudgetRptGrpEntity2.ConnectionString = Nothing
-        Me.cboBudgetRptGrpEntity2.DataType = DrateTix.FMerge_LookUp.intDataType.ALL
+        Me.cboBudgetRptGrpEntity2.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBudgetRptGrpEntity2.DecimalPoint = 0
         Me.cboBudgetRptGrpEntity2.IncludeField = Nothing
         Me.cboBudgetRptGrpEntity2.IncludeID = False
@@ -408,7 +408,7 @@ Partial Class Trx_DataExtractExport_Consol_Other
         Me.cboBudgetRptGrpEntity1.assemblyName = Nothing
         Me.cboBudgetRptGrpEntity1.BackColor = System.Drawing.Color.Transparent
         Me.cboBudgetRptGrpEntity1.ConnectionString = Nothing
-        Me.cboBudgetRptGrpEntity1.DataType = DrateTix.FMerge_LookUp.intDataType.ALL
+        Me.cboBudgetRptGrpEntity1.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBudgetRptGrpEntity1.DecimalPoint = 0
         Me.cboBudgetRptGrpEntity1.IncludeField = Nothing
         Me.cboBudgetRptGrpEntity1.IncludeID = False

@@ -1,5 +1,5 @@
 Partial Public Class Trx_Edit_COAMapping
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     '-----------------------------------------------------------------------
     '                   Class Objects Declaration

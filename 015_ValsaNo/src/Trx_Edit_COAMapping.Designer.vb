@@ -1,5 +1,5 @@
 Partial Class Trx_Edit_COAMapping
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -191,7 +191,7 @@ Partial Class Trx_Edit_COAMapping
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.intDataTypeText
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -200,7 +200,7 @@ Partial Class Trx_Edit_COAMapping
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intPopup
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -227,7 +227,7 @@ Partial Class Trx_Edit_COAMapping
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.intDataTypeText
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -236,7 +236,7 @@ Partial Class Trx_Edit_COAMapping
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intSetup
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -319,7 +319,7 @@ Partial Class Trx_Edit_COAMapping
         Me.cboTBType.assemblyName = ""
         Me.cboTBType.BackColor = System.Drawing.Color.Transparent
         Me.cboTBType.ConnectionString = Nothing
-        Me.cboTBType.DataType = DrateTix.FMerge_LookUp.intDataType.intDataTypeText
+        Me.cboTBType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTBType.DecimalPoint = 0
         Me.cboTBType.IncludeField = Nothing
         Me.cboTBType.IncludeID = False
@@ -328,7 +328,7 @@ Partial Class Trx_Edit_COAMapping
         Me.cboTBType.MaxLength = Nothing
         Me.cboTBType.Name = "cboTBType"
         Me.cboTBType.OrderBy = Nothing
-        Me.cboTBType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intPopup
+        Me.cboTBType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTBType.ReturnValue = Nothing
         Me.cboTBType.RowsPerPage = 0
         Me.cboTBType.SetQuerry = Nothing
@@ -359,8 +359,8 @@ Partial Class Trx_Edit_COAMapping
         '
         'txtTBNet
         '
-        Me.txtTBNet.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.intNegativeNone
-        Me.txtTBNet.DataType = DrateTix.FMerge_NumberBox.intDataType.intDataTypeNumber
+        Me.txtTBNet.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTBNet.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBNet.DecimalPoint = 0
         Me.txtTBNet.Enabled = False
         Me.txtTBNet.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -374,8 +374,8 @@ Partial Class Trx_Edit_COAMapping
         '
         'txtTBCredit
         '
-        Me.txtTBCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.intNegativeNone
-        Me.txtTBCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.intDataTypeNumber
+        Me.txtTBCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTBCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBCredit.DecimalPoint = 0
         Me.txtTBCredit.Enabled = False
         Me.txtTBCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -389,8 +389,8 @@ Partial Class Trx_Edit_COAMapping
         '
         'txtTBDebit
         '
-        Me.txtTBDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.intNegativeNone
-        Me.txtTBDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.intDataTypeNumber
+        Me.txtTBDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTBDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBDebit.DecimalPoint = 0
         Me.txtTBDebit.Enabled = False
         Me.txtTBDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -512,7 +512,7 @@ Partial Class Trx_Edit_COAMapping
         Me.cboMappingSort.assemblyName = ""
         Me.cboMappingSort.BackColor = System.Drawing.Color.Transparent
         Me.cboMappingSort.ConnectionString = Nothing
-        Me.cboMappingSort.DataType = DrateTix.FMerge_LookUp.intDataType.intDataTypeText
+        Me.cboMappingSort.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMappingSort.DecimalPoint = 0
         Me.cboMappingSort.IncludeField = Nothing
         Me.cboMappingSort.IncludeID = False
@@ -521,7 +521,7 @@ Partial Class Trx_Edit_COAMapping
         Me.cboMappingSort.MaxLength = Nothing
         Me.cboMappingSort.Name = "cboMappingSort"
         Me.cboMappingSort.OrderBy = Nothing
-        Me.cboMappingSort.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intPopup
+        Me.cboMappingSort.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMappingSort.ReturnValue = Nothing
         Me.cboMappingSort.RowsPerPage = 0
         Me.cboMappingSort.SetQuerry = Nothing
@@ -660,8 +660,8 @@ Partial Class Trx_Edit_COAMapping
         '
         'txtLevel2Total
         '
-        Me.txtLevel2Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.intNegativeNone
-        Me.txtLevel2Total.DataType = DrateTix.FMerge_NumberBox.intDataType.intDataTypeNumber
+        Me.txtLevel2Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtLevel2Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtLevel2Total.DecimalPoint = 0
         Me.txtLevel2Total.Enabled = False
         Me.txtLevel2Total.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -820,8 +820,8 @@ Partial Class Trx_Edit_COAMapping
         '
         'txtLevel3Total
         '
-        Me.txtLevel3Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.intNegativeNone
-        Me.txtLevel3Total.DataType = DrateTix.FMerge_NumberBox.intDataType.intDataTypeNumber
+        Me.txtLevel3Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtLevel3Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtLevel3Total.DecimalPoint = 0
         Me.txtLevel3Total.Enabled = False
         Me.txtLevel3Total.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -962,8 +962,8 @@ Partial Class Trx_Edit_COAMapping
         '
         'txtLevel4Total
         '
-        Me.txtLevel4Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.intNegativeNone
-        Me.txtLevel4Total.DataType = DrateTix.FMerge_NumberBox.intDataType.intDataTypeNumber
+        Me.txtLevel4Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtLevel4Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtLevel4Total.DecimalPoint = 0
         Me.txtLevel4Total.Enabled = False
         Me.txtLevel4Total.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1099,7 +1099,7 @@ Partial Class Trx_Edit_COAMapping
         Me.cboEffectivePeriod.assemblyName = "ObreRix"
         Me.cboEffectivePeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboEffectivePeriod.ConnectionString = Nothing
-        Me.cboEffectivePeriod.DataType = DrateTix.FMerge_LookUp.intDataType.intDataTypeText
+        Me.cboEffectivePeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEffectivePeriod.DecimalPoint = 0
         Me.cboEffectivePeriod.IncludeField = Nothing
         Me.cboEffectivePeriod.IncludeID = False
@@ -1108,7 +1108,7 @@ Partial Class Trx_Edit_COAMapping
         Me.cboEffectivePeriod.MaxLength = Nothing
         Me.cboEffectivePeriod.Name = "cboEffectivePeriod"
         Me.cboEffectivePeriod.OrderBy = Nothing
-        Me.cboEffectivePeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.intPopup
+        Me.cboEffectivePeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEffectivePeriod.ReturnValue = Nothing
         Me.cboEffectivePeriod.RowsPerPage = 0
         Me.cboEffectivePeriod.SetQuerry = Nothing
@@ -1140,7 +1140,7 @@ Partial Class Trx_Edit_COAMapping
         '
         'txtEffectiveYear
         '
-        Me.txtEffectiveYear.DataType = DrateTix.FMerge_TextBox.intDataType.intDataTypeText
+        Me.txtEffectiveYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEffectiveYear.Enabled = False
         Me.txtEffectiveYear.Location = New System.Drawing.Point(73, 41)
         Me.txtEffectiveYear.MaxLength = 255
@@ -1162,7 +1162,7 @@ Partial Class Trx_Edit_COAMapping
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.intDataTypeText
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtCode.Location = New System.Drawing.Point(109, 48)
         Me.txtCode.MaxLength = 20
@@ -1184,7 +1184,7 @@ Partial Class Trx_Edit_COAMapping
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.intDataTypeText
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(109, 70)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"

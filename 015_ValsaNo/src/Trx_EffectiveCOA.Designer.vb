@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_EffectiveCOA
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -172,7 +172,7 @@ Partial Class Trx_EffectiveCOA
         '
         'txtEffectiveYear
         '
-        Me.txtEffectiveYear.DataType = DrateTix.FMerge_TextBox.intDataType.number_integer
+        Me.txtEffectiveYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEffectiveYear.Enabled = False
         Me.txtEffectiveYear.Location = New System.Drawing.Point(633, 79)
         Me.txtEffectiveYear.MaxLength = 255
@@ -219,7 +219,7 @@ Partial Class Trx_EffectiveCOA
         Me.cboEffectivePeriod.assemblyName = "ObreRix"
         Me.cboEffectivePeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboEffectivePeriod.ConnectionString = Nothing
-        Me.cboEffectivePeriod.DataType = DrateTix.FMerge_LookUp.intDataType.nvarchar_type
+        Me.cboEffectivePeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEffectivePeriod.DecimalPoint = 0
         Me.cboEffectivePeriod.IncludeField = Nothing
         Me.cboEffectivePeriod.IncludeID = False
@@ -228,7 +228,7 @@ Partial Class Trx_EffectiveCOA
         Me.cboEffectivePeriod.MaxLength = Nothing
         Me.cboEffectivePeriod.Name = "cboEffectivePeriod"
         Me.cboEffectivePeriod.OrderBy = Nothing
-        Me.cboEffectivePeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.strQuerry
+        Me.cboEffectivePeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEffectivePeriod.ReturnValue = Nothing
         Me.cboEffectivePeriod.RowsPerPage = 0
         Me.cboEffectivePeriod.SetQuerry = Nothing
@@ -245,7 +245,7 @@ Partial Class Trx_EffectiveCOA
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.nvarchar_type
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.Enabled = False
         Me.cboEntity.IncludeField = Nothing
@@ -255,7 +255,7 @@ Partial Class Trx_EffectiveCOA
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.strQuerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing

@@ -3,7 +3,7 @@
 ''' re-initialises it and zeroes the dirty flags.
 ''' </summary>
 Public Class Trx_EffectiveCOA
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Dim pclsTrxEffectiveCOA As New clsTrxEffectiveCOA
     Dim pclsCommon As New FMergeBusiness.clsCommon

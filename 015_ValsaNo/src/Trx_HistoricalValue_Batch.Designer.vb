@@ -121,7 +121,7 @@ Partial Class Trx_HistoricalValue_Batch
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.GeneralText
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(627, 41)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -148,7 +148,7 @@ Partial Class Trx_HistoricalValue_Batch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.GeneralText
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -157,7 +157,7 @@ Partial Class Trx_HistoricalValue_Batch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Advance
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -185,7 +185,7 @@ Partial Class Trx_HistoricalValue_Batch
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.GeneralText
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -194,7 +194,7 @@ Partial Class Trx_HistoricalValue_Batch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Simple
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -274,7 +274,7 @@ Partial Class Trx_HistoricalValue_Batch
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.GeneralText
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -283,7 +283,7 @@ Partial Class Trx_HistoricalValue_Batch
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Advance
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_InterCoDiv_Batch
-    Inherits FMerge.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -128,7 +128,7 @@ Partial Class Trx_InterCoDiv_Batch
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Code
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -137,7 +137,7 @@ Partial Class Trx_InterCoDiv_Batch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Dataset
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -247,7 +247,7 @@ Partial Class Trx_InterCoDiv_Batch
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.Numeric
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(738, 175)
@@ -257,7 +257,7 @@ Partial Class Trx_InterCoDiv_Batch
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.Numeric
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(621, 175)
@@ -273,7 +273,7 @@ Partial Class Trx_InterCoDiv_Batch
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Code
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -282,7 +282,7 @@ Partial Class Trx_InterCoDiv_Batch
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Dataview
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -299,7 +299,7 @@ Partial Class Trx_InterCoDiv_Batch
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Code
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -308,7 +308,7 @@ Partial Class Trx_InterCoDiv_Batch
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Dataview
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -325,7 +325,7 @@ Partial Class Trx_InterCoDiv_Batch
         Me.cboFilterGroup.assemblyName = "ObreRix"
         Me.cboFilterGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboFilterGroup.ConnectionString = Nothing
-        Me.cboFilterGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Code
+        Me.cboFilterGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFilterGroup.DecimalPoint = 0
         Me.cboFilterGroup.IncludeField = Nothing
         Me.cboFilterGroup.IncludeID = False
@@ -334,7 +334,7 @@ Partial Class Trx_InterCoDiv_Batch
         Me.cboFilterGroup.MaxLength = Nothing
         Me.cboFilterGroup.Name = "cboFilterGroup"
         Me.cboFilterGroup.OrderBy = Nothing
-        Me.cboFilterGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Dataview
+        Me.cboFilterGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFilterGroup.ReturnValue = Nothing
         Me.cboFilterGroup.RowsPerPage = 0
         Me.cboFilterGroup.SetQuerry = Nothing
@@ -383,7 +383,7 @@ Partial Class Trx_InterCoDiv_Batch
         Me.cboAgrEntity.assemblyName = Nothing
         Me.cboAgrEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboAgrEntity.ConnectionString = Nothing
-        Me.cboAgrEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Code
+        Me.cboAgrEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAgrEntity.DecimalPoint = 0
         Me.cboAgrEntity.IncludeField = Nothing
         Me.cboAgrEntity.IncludeID = False
@@ -392,7 +392,7 @@ Partial Class Trx_InterCoDiv_Batch
         Me.cboAgrEntity.MaxLength = Nothing
         Me.cboAgrEntity.Name = "cboAgrEntity"
         Me.cboAgrEntity.OrderBy = Nothing
-        Me.cboAgrEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Dataview
+        Me.cboAgrEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAgrEntity.ReturnValue = Nothing
         Me.cboAgrEntity.RowsPerPage = 0
         Me.cboAgrEntity.SetQuerry = Nothing

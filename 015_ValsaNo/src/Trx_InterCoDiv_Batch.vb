@@ -5,7 +5,7 @@ Imports RalviRel
 
 
 Public Class Trx_InterCoDiv_Batch
-    Inherits FMerge.bsForm
+    Inherits DrateTix.bsForm
     Private pclsTrxInterCoDivBatch As New clsTrxInterCoDivBatch
     Private pclsWProcessOBTB As New clsWProcessOBTB
     Private pclsPeriod As New clsPeriod

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_Interco_OffSet_SubGroupExport
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -119,7 +119,7 @@ Partial Class Trx_Interco_OffSet_SubGroupExport
         'txtDefaultLoc
         '
         Me.txtDefaultLoc.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtDefaultLoc.DataType = DrateTix.FMerge_TextBox.intDataType.TextType
+        Me.txtDefaultLoc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDefaultLoc.Enabled = False
         Me.txtDefaultLoc.Location = New System.Drawing.Point(122, 72)
         Me.txtDefaultLoc.Name = "txtDefaultLoc"
@@ -161,7 +161,7 @@ Partial Class Trx_Interco_OffSet_SubGroupExport
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.TextType
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(122, 99)
         Me.txtFileName.Name = "txtFileName"
         Me.txtFileName.Size = New System.Drawing.Size(310, 20)
@@ -185,7 +185,7 @@ Partial Class Trx_Interco_OffSet_SubGroupExport
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.TextType
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -194,7 +194,7 @@ Partial Class Trx_Interco_OffSet_SubGroupExport
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SpName
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -233,7 +233,7 @@ Partial Class Trx_Interco_OffSet_SubGroupExport
         Me.cboExclusion.assemblyName = "ValsaNo"
         Me.cboExclusion.BackColor = System.Drawing.Color.Transparent
         Me.cboExclusion.ConnectionString = Nothing
-        Me.cboExclusion.DataType = DrateTix.FMerge_LookUp.intDataType.TextType
+        Me.cboExclusion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboExclusion.DecimalPoint = 0
         Me.cboExclusion.IncludeField = Nothing
         Me.cboExclusion.IncludeID = False
@@ -242,7 +242,7 @@ Partial Class Trx_Interco_OffSet_SubGroupExport
         Me.cboExclusion.MaxLength = Nothing
         Me.cboExclusion.Name = "cboExclusion"
         Me.cboExclusion.OrderBy = Nothing
-        Me.cboExclusion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Tablename
+        Me.cboExclusion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboExclusion.ReturnValue = Nothing
         Me.cboExclusion.RowsPerPage = 0
         Me.cboExclusion.SetQuerry = Nothing
@@ -270,7 +270,7 @@ Partial Class Trx_Interco_OffSet_SubGroupExport
         Me.cboExportOption.assemblyName = Nothing
         Me.cboExportOption.BackColor = System.Drawing.Color.Transparent
         Me.cboExportOption.ConnectionString = Nothing
-        Me.cboExportOption.DataType = DrateTix.FMerge_LookUp.intDataType.TextType
+        Me.cboExportOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboExportOption.DecimalPoint = 0
         Me.cboExportOption.IncludeField = Nothing
         Me.cboExportOption.IncludeID = False
@@ -279,7 +279,7 @@ Partial Class Trx_Interco_OffSet_SubGroupExport
         Me.cboExportOption.MaxLength = Nothing
         Me.cboExportOption.Name = "cboExportOption"
         Me.cboExportOption.OrderBy = Nothing
-        Me.cboExportOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Tablename
+        Me.cboExportOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboExportOption.ReturnValue = Nothing
         Me.cboExportOption.RowsPerPage = 0
         Me.cboExportOption.SetQuerry = Nothing

@@ -143,7 +143,7 @@ Partial Class Trx_Interco_OffsetUpdate_Tool
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Others
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -241,7 +241,7 @@ Partial Class Trx_Interco_OffsetUpdate_Tool
         'numAddAvrRate
         '
         Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.TwoDecimal
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddAvrRate.Location = New System.Drawing.Point(664, 166)
@@ -298,7 +298,7 @@ Partial Class Trx_Interco_OffsetUpdate_Tool
         'numClosingRate
         '
         Me.numClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.TwoDecimal
+        Me.numClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numClosingRate.DecimalPoint = 13
         Me.numClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numClosingRate.Location = New System.Drawing.Point(664, 192)

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_Interco_Offset_Entry
-    Inherits FMergeBusiness.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -127,7 +127,7 @@ Partial Class Trx_Interco_Offset_Entry
         Me.cboEntity.assemblyName = ""
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Non_Numeric
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -136,7 +136,7 @@ Partial Class Trx_Interco_Offset_Entry
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.without_WhereClause
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -163,7 +163,7 @@ Partial Class Trx_Interco_Offset_Entry
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Non_Numeric
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -172,7 +172,7 @@ Partial Class Trx_Interco_Offset_Entry
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.with_WhereClause
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -230,8 +230,8 @@ Partial Class Trx_Interco_Offset_Entry
         '
         'numAddAvrRate
         '
-        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Non_Negative
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Double_Type
+        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddAvrRate.Location = New System.Drawing.Point(717, 59)
@@ -244,7 +244,7 @@ Partial Class Trx_Interco_Offset_Entry
         '
         'numAddAvrDesc
         '
-        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Non_Numeric
+        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrDesc.Enabled = False
         Me.numAddAvrDesc.Location = New System.Drawing.Point(566, 59)
         Me.numAddAvrDesc.Name = "numAddAvrDesc"
@@ -255,7 +255,7 @@ Partial Class Trx_Interco_Offset_Entry
         '
         'numAddAvrCode
         '
-        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.Non_Numeric
+        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrCode.Enabled = False
         Me.numAddAvrCode.Location = New System.Drawing.Point(499, 59)
         Me.numAddAvrCode.Name = "numAddAvrCode"
@@ -283,7 +283,7 @@ Partial Class Trx_Interco_Offset_Entry
         Me.cboImmediateHolding.assemblyName = "ObreRix"
         Me.cboImmediateHolding.BackColor = System.Drawing.Color.Transparent
         Me.cboImmediateHolding.ConnectionString = Nothing
-        Me.cboImmediateHolding.DataType = DrateTix.FMerge_LookUp.intDataType.Non_Numeric
+        Me.cboImmediateHolding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboImmediateHolding.DecimalPoint = 0
         Me.cboImmediateHolding.IncludeField = Nothing
         Me.cboImmediateHolding.IncludeID = False
@@ -292,7 +292,7 @@ Partial Class Trx_Interco_Offset_Entry
         Me.cboImmediateHolding.MaxLength = Nothing
         Me.cboImmediateHolding.Name = "cboImmediateHolding"
         Me.cboImmediateHolding.OrderBy = Nothing
-        Me.cboImmediateHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.without_WhereClause
+        Me.cboImmediateHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboImmediateHolding.ReturnValue = Nothing
         Me.cboImmediateHolding.RowsPerPage = 0
         Me.cboImmediateHolding.SetQuerry = Nothing
@@ -304,8 +304,8 @@ Partial Class Trx_Interco_Offset_Entry
         '
         'numClosingRate
         '
-        Me.numClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Non_Negative
-        Me.numClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Double_Type
+        Me.numClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numClosingRate.DecimalPoint = 13
         Me.numClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numClosingRate.Location = New System.Drawing.Point(717, 82)
@@ -318,7 +318,7 @@ Partial Class Trx_Interco_Offset_Entry
         '
         'numClosingDesc
         '
-        Me.numClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Non_Numeric
+        Me.numClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numClosingDesc.Enabled = False
         Me.numClosingDesc.Location = New System.Drawing.Point(566, 82)
         Me.numClosingDesc.Name = "numClosingDesc"
@@ -329,7 +329,7 @@ Partial Class Trx_Interco_Offset_Entry
         '
         'numClosingCode
         '
-        Me.numClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.Non_Numeric
+        Me.numClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numClosingCode.Enabled = False
         Me.numClosingCode.Location = New System.Drawing.Point(499, 82)
         Me.numClosingCode.Name = "numClosingCode"

@@ -6,7 +6,7 @@ Imports RalviRel
 ''' contra entity, or from equity rates, and local amount is Amount times Rate.
 ''' </summary>
 Public Class Trx_Interco_Offset_Entry
-    Inherits FMergeBusiness.bsForm
+    Inherits DrateTix.bsForm
     Dim pclsTrxIntercoOffsetEntry As New clsTrxIntercoOffsetEntry
     ''' <summary>
     ''' Set to 1 only while the Close button handler runs.

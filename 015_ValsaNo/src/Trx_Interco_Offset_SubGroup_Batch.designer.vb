@@ -143,7 +143,7 @@ Partial Class Trx_Interco_Offset_SubGroup_Batch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.String
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -208,7 +208,7 @@ Partial Class Trx_Interco_Offset_SubGroup_Batch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.String_ByDatatable
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -319,7 +319,7 @@ Partial Class Trx_Interco_Offset_SubGroup_Batch
         Me.cboImportOption.MaxLength = Nothing
         Me.cboImportOption.Name = "cboImportOption"
         Me.cboImportOption.OrderBy = Nothing
-        Me.cboImportOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.String
+        Me.cboImportOption.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboImportOption.ReturnValue = Nothing
         Me.cboImportOption.RowsPerPage = 0
         Me.cboImportOption.SetQuerry = Nothing

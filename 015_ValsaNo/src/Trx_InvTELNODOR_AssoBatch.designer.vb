@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_InvTELNODOR_AssoBatch
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -144,7 +144,7 @@ Partial Class Trx_InvTELNODOR_AssoBatch
         Me.cboMIPL.assemblyName = Nothing
         Me.cboMIPL.BackColor = System.Drawing.Color.Transparent
         Me.cboMIPL.ConnectionString = Nothing
-        Me.cboMIPL.DataType = DrateTix.FMerge_LookUp.intDataType.txt
+        Me.cboMIPL.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMIPL.DecimalPoint = 0
         Me.cboMIPL.IncludeField = Nothing
         Me.cboMIPL.IncludeID = False
@@ -180,7 +180,7 @@ Partial Class Trx_InvTELNODOR_AssoBatch
         Me.cboMIBS.assemblyName = Nothing
         Me.cboMIBS.BackColor = System.Drawing.Color.Transparent
         Me.cboMIBS.ConnectionString = Nothing
-        Me.cboMIBS.DataType = DrateTix.FMerge_LookUp.intDataType.txt
+        Me.cboMIBS.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMIBS.DecimalPoint = 0
         Me.cboMIBS.IncludeField = Nothing
         Me.cboMIBS.IncludeID = False
@@ -285,7 +285,7 @@ Partial Class Trx_InvTELNODOR_AssoBatch
         '
         'txtDefaultRemark
         '
-        Me.txtDefaultRemark.DataType = DrateTix.FMerge_TextBox.intDataType.txt
+        Me.txtDefaultRemark.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDefaultRemark.Location = New System.Drawing.Point(690, 62)
         Me.txtDefaultRemark.Name = "txtDefaultRemark"
         Me.txtDefaultRemark.Size = New System.Drawing.Size(262, 20)
@@ -294,7 +294,7 @@ Partial Class Trx_InvTELNODOR_AssoBatch
         '
         'txtDefaultAggregate
         '
-        Me.txtDefaultAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.txt
+        Me.txtDefaultAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDefaultAggregate.Location = New System.Drawing.Point(690, 37)
         Me.txtDefaultAggregate.Name = "txtDefaultAggregate"
         Me.txtDefaultAggregate.Size = New System.Drawing.Size(262, 20)
@@ -319,7 +319,7 @@ Partial Class Trx_InvTELNODOR_AssoBatch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.txt
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -345,7 +345,7 @@ Partial Class Trx_InvTELNODOR_AssoBatch
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.txt
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -354,7 +354,7 @@ Partial Class Trx_InvTELNODOR_AssoBatch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Frequent
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -371,7 +371,7 @@ Partial Class Trx_InvTELNODOR_AssoBatch
         Me.cboAgrGroup.assemblyName = Nothing
         Me.cboAgrGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboAgrGroup.ConnectionString = Nothing
-        Me.cboAgrGroup.DataType = DrateTix.FMerge_LookUp.intDataType.txt
+        Me.cboAgrGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAgrGroup.DecimalPoint = 0
         Me.cboAgrGroup.IncludeField = Nothing
         Me.cboAgrGroup.IncludeID = False
@@ -391,7 +391,7 @@ Partial Class Trx_InvTELNODOR_AssoBatch
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.txt
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(738, 175)
@@ -401,7 +401,7 @@ Partial Class Trx_InvTELNODOR_AssoBatch
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.txt
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(621, 175)
@@ -417,7 +417,7 @@ Partial Class Trx_InvTELNODOR_AssoBatch
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.txt
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -443,7 +443,7 @@ Partial Class Trx_InvTELNODOR_AssoBatch
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.txt
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False

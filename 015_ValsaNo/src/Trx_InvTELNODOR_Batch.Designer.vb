@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_InvTELNODOR_Batch
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -149,7 +149,7 @@ Partial Class Trx_InvTELNODOR_Batch
         '
         'txtDefaultAggregate
         '
-        Me.txtDefaultAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.TextString
+        Me.txtDefaultAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDefaultAggregate.Location = New System.Drawing.Point(690, 37)
         Me.txtDefaultAggregate.Name = "txtDefaultAggregate"
         Me.txtDefaultAggregate.Size = New System.Drawing.Size(262, 20)
@@ -174,7 +174,7 @@ Partial Class Trx_InvTELNODOR_Batch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -200,7 +200,7 @@ Partial Class Trx_InvTELNODOR_Batch
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -209,7 +209,7 @@ Partial Class Trx_InvTELNODOR_Batch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FinancialPeriod
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -291,7 +291,7 @@ Partial Class Trx_InvTELNODOR_Batch
         '
         'txtDefaultRemark
         '
-        Me.txtDefaultRemark.DataType = DrateTix.FMerge_TextBox.intDataType.TextString
+        Me.txtDefaultRemark.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDefaultRemark.Location = New System.Drawing.Point(690, 62)
         Me.txtDefaultRemark.Name = "txtDefaultRemark"
         Me.txtDefaultRemark.Size = New System.Drawing.Size(262, 20)
@@ -338,7 +338,7 @@ Partial Class Trx_InvTELNODOR_Batch
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.TextString
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(738, 175)
@@ -348,7 +348,7 @@ Partial Class Trx_InvTELNODOR_Batch
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.TextString
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(621, 175)
@@ -364,7 +364,7 @@ Partial Class Trx_InvTELNODOR_Batch
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -390,7 +390,7 @@ Partial Class Trx_InvTELNODOR_Batch
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -416,7 +416,7 @@ Partial Class Trx_InvTELNODOR_Batch
         Me.cboMIPL.assemblyName = Nothing
         Me.cboMIPL.BackColor = System.Drawing.Color.Transparent
         Me.cboMIPL.ConnectionString = Nothing
-        Me.cboMIPL.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboMIPL.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMIPL.DecimalPoint = 0
         Me.cboMIPL.IncludeField = Nothing
         Me.cboMIPL.IncludeID = False
@@ -452,7 +452,7 @@ Partial Class Trx_InvTELNODOR_Batch
         Me.cboMIBS.assemblyName = Nothing
         Me.cboMIBS.BackColor = System.Drawing.Color.Transparent
         Me.cboMIBS.ConnectionString = Nothing
-        Me.cboMIBS.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboMIBS.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMIBS.DecimalPoint = 0
         Me.cboMIBS.IncludeField = Nothing
         Me.cboMIBS.IncludeID = False
@@ -488,7 +488,7 @@ Partial Class Trx_InvTELNODOR_Batch
         Me.cboAgrGroup.assemblyName = Nothing
         Me.cboAgrGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboAgrGroup.ConnectionString = Nothing
-        Me.cboAgrGroup.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboAgrGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAgrGroup.DecimalPoint = 0
         Me.cboAgrGroup.IncludeField = Nothing
         Me.cboAgrGroup.IncludeID = False

@@ -145,7 +145,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboMIPL.assemblyName = Nothing
         Me.cboMIPL.BackColor = System.Drawing.Color.Transparent
         Me.cboMIPL.ConnectionString = Nothing
-        Me.cboMIPL.DataType = DrateTix.FMerge_LookUp.intDataType.T_VarChar
+        Me.cboMIPL.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMIPL.DecimalPoint = 0
         Me.cboMIPL.IncludeField = Nothing
         Me.cboMIPL.IncludeID = False
@@ -154,7 +154,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboMIPL.MaxLength = Nothing
         Me.cboMIPL.Name = "cboMIPL"
         Me.cboMIPL.OrderBy = Nothing
-        Me.cboMIPL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL
+        Me.cboMIPL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMIPL.ReturnValue = Nothing
         Me.cboMIPL.RowsPerPage = 0
         Me.cboMIPL.SetQuerry = Nothing
@@ -181,7 +181,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboMIBS.assemblyName = Nothing
         Me.cboMIBS.BackColor = System.Drawing.Color.Transparent
         Me.cboMIBS.ConnectionString = Nothing
-        Me.cboMIBS.DataType = DrateTix.FMerge_LookUp.intDataType.T_VarChar
+        Me.cboMIBS.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMIBS.DecimalPoint = 0
         Me.cboMIBS.IncludeField = Nothing
         Me.cboMIBS.IncludeID = False
@@ -190,7 +190,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboMIBS.MaxLength = Nothing
         Me.cboMIBS.Name = "cboMIBS"
         Me.cboMIBS.OrderBy = Nothing
-        Me.cboMIBS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL
+        Me.cboMIBS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMIBS.ReturnValue = Nothing
         Me.cboMIBS.RowsPerPage = 0
         Me.cboMIBS.SetQuerry = Nothing
@@ -319,7 +319,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.T_VarChar
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -328,7 +328,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -345,7 +345,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.T_VarChar
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -354,7 +354,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableMain
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -371,7 +371,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboAgrGroup.assemblyName = Nothing
         Me.cboAgrGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboAgrGroup.ConnectionString = Nothing
-        Me.cboAgrGroup.DataType = DrateTix.FMerge_LookUp.intDataType.T_VarChar
+        Me.cboAgrGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAgrGroup.DecimalPoint = 0
         Me.cboAgrGroup.IncludeField = Nothing
         Me.cboAgrGroup.IncludeID = False
@@ -380,7 +380,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboAgrGroup.MaxLength = Nothing
         Me.cboAgrGroup.Name = "cboAgrGroup"
         Me.cboAgrGroup.OrderBy = Nothing
-        Me.cboAgrGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL
+        Me.cboAgrGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAgrGroup.ReturnValue = Nothing
         Me.cboAgrGroup.RowsPerPage = 0
         Me.cboAgrGroup.SetQuerry = Nothing
@@ -417,7 +417,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.T_VarChar
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -426,7 +426,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -443,7 +443,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.T_VarChar
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -452,7 +452,7 @@ Partial Class Trx_InvtranAsso_Batch
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_MBRS_ModifyXBRLtool
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -148,7 +148,7 @@ Partial Class Trx_MBRS_ModifyXBRLtool
         'txtDefaultLoc
         '
         Me.txtDefaultLoc.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtDefaultLoc.DataType = DrateTix.FMerge_TextBox.intDataType.dtStr
+        Me.txtDefaultLoc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDefaultLoc.Enabled = False
         Me.txtDefaultLoc.Location = New System.Drawing.Point(122, 57)
         Me.txtDefaultLoc.Name = "txtDefaultLoc"
@@ -206,7 +206,7 @@ Partial Class Trx_MBRS_ModifyXBRLtool
         '
         'txtDateDiff
         '
-        Me.txtDateDiff.DataType = DrateTix.FMerge_TextBox.intDataType.dtStr
+        Me.txtDateDiff.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDateDiff.Location = New System.Drawing.Point(224, 105)
         Me.txtDateDiff.Name = "txtDateDiff"
         Me.txtDateDiff.Size = New System.Drawing.Size(100, 20)
@@ -223,7 +223,7 @@ Partial Class Trx_MBRS_ModifyXBRLtool
         '
         'txtDateAdd
         '
-        Me.txtDateAdd.DataType = DrateTix.FMerge_TextBox.intDataType.dtStr
+        Me.txtDateAdd.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDateAdd.Location = New System.Drawing.Point(411, 103)
         Me.txtDateAdd.Name = "txtDateAdd"
         Me.txtDateAdd.Size = New System.Drawing.Size(100, 20)
@@ -232,7 +232,7 @@ Partial Class Trx_MBRS_ModifyXBRLtool
         'txtKey
         '
         Me.txtKey.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtKey.DataType = DrateTix.FMerge_TextBox.intDataType.dtStr
+        Me.txtKey.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtKey.Enabled = False
         Me.txtKey.Location = New System.Drawing.Point(14, 227)
         Me.txtKey.Name = "txtKey"
@@ -252,7 +252,7 @@ Partial Class Trx_MBRS_ModifyXBRLtool
         'txtEncryptKey
         '
         Me.txtEncryptKey.BackColor = System.Drawing.Color.White
-        Me.txtEncryptKey.DataType = DrateTix.FMerge_TextBox.intDataType.dtStr
+        Me.txtEncryptKey.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEncryptKey.Location = New System.Drawing.Point(14, 253)
         Me.txtEncryptKey.Name = "txtEncryptKey"
         Me.txtEncryptKey.Size = New System.Drawing.Size(385, 20)
@@ -270,7 +270,7 @@ Partial Class Trx_MBRS_ModifyXBRLtool
         'txtInput
         '
         Me.txtInput.BackColor = System.Drawing.Color.White
-        Me.txtInput.DataType = DrateTix.FMerge_TextBox.intDataType.dtStr
+        Me.txtInput.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtInput.Location = New System.Drawing.Point(14, 279)
         Me.txtInput.Name = "txtInput"
         Me.txtInput.Size = New System.Drawing.Size(385, 20)
@@ -279,7 +279,7 @@ Partial Class Trx_MBRS_ModifyXBRLtool
         'txtOutput
         '
         Me.txtOutput.BackColor = System.Drawing.Color.White
-        Me.txtOutput.DataType = DrateTix.FMerge_TextBox.intDataType.dtStr
+        Me.txtOutput.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtOutput.Location = New System.Drawing.Point(14, 305)
         Me.txtOutput.Name = "txtOutput"
         Me.txtOutput.Size = New System.Drawing.Size(385, 20)
@@ -305,7 +305,7 @@ Partial Class Trx_MBRS_ModifyXBRLtool
         '
         'txtMonthInterval
         '
-        Me.txtMonthInterval.DataType = DrateTix.FMerge_TextBox.intDataType.dtStr
+        Me.txtMonthInterval.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtMonthInterval.Location = New System.Drawing.Point(299, 188)
         Me.txtMonthInterval.Name = "txtMonthInterval"
         Me.txtMonthInterval.Size = New System.Drawing.Size(100, 20)
@@ -313,7 +313,7 @@ Partial Class Trx_MBRS_ModifyXBRLtool
         '
         'txtRenewDate
         '
-        Me.txtRenewDate.DataType = DrateTix.FMerge_TextBox.intDataType.dtStr
+        Me.txtRenewDate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRenewDate.Location = New System.Drawing.Point(299, 162)
         Me.txtRenewDate.Name = "txtRenewDate"
         Me.txtRenewDate.Size = New System.Drawing.Size(100, 20)

@@ -1,7 +1,7 @@
 Imports FMergeBusiness
 
 Public Class Trx_OCIDescription
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Variables Declaration - Trx_OtherCategory: Item Tab"
     Private pclsOtherCategory As New clsOCIDescription

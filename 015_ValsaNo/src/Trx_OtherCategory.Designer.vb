@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_OtherCategory
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -111,7 +111,7 @@ Partial Class Trx_OtherCategory
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.pText
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(182, 123)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -163,7 +163,7 @@ Partial Class Trx_OtherCategory
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.pText
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(182, 84)
         Me.txtCode.MaxLength = 6
         Me.txtCode.Name = "txtCode"
@@ -178,7 +178,7 @@ Partial Class Trx_OtherCategory
         Me.cboType.assemblyName = Nothing
         Me.cboType.BackColor = System.Drawing.Color.Transparent
         Me.cboType.ConnectionString = Nothing
-        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.pText
+        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboType.DecimalPoint = 0
         Me.cboType.IncludeField = Nothing
         Me.cboType.IncludeID = False
@@ -187,7 +187,7 @@ Partial Class Trx_OtherCategory
         Me.cboType.MaxLength = Nothing
         Me.cboType.Name = "cboType"
         Me.cboType.OrderBy = Nothing
-        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ttParameter
+        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboType.ReturnValue = Nothing
         Me.cboType.RowsPerPage = 0
         Me.cboType.SetQuerry = Nothing

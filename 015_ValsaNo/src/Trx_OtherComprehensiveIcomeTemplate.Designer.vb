@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_OtherComprehensiveIcomeTemplate
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -207,7 +207,7 @@ Partial Class Trx_OtherComprehensiveIcomeTemplate
         Me.cboPercentageOfShareholding.MaxLength = Nothing
         Me.cboPercentageOfShareholding.Name = "cboPercentageOfShareholding"
         Me.cboPercentageOfShareholding.OrderBy = Nothing
-        Me.cboPercentageOfShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SelectedLookUpvalue
+        Me.cboPercentageOfShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPercentageOfShareholding.ReturnValue = Nothing
         Me.cboPercentageOfShareholding.RowsPerPage = 0
         Me.cboPercentageOfShareholding.SetQuerry = Nothing
@@ -275,7 +275,7 @@ Partial Class Trx_OtherComprehensiveIcomeTemplate
         Me.cboInvestingCo.MaxLength = Nothing
         Me.cboInvestingCo.Name = "cboInvestingCo"
         Me.cboInvestingCo.OrderBy = Nothing
-        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SelectedLookUpvalue
+        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCo.ReturnValue = Nothing
         Me.cboInvestingCo.RowsPerPage = 0
         Me.cboInvestingCo.SetQuerry = Nothing
@@ -301,7 +301,7 @@ Partial Class Trx_OtherComprehensiveIcomeTemplate
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SelectedLookUpvalue
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_OtherSubCategory
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -24,15 +24,15 @@ Partial Class Trx_OtherSubCategory
         Me.lblSubCategory = New System.Windows.Forms.Label
         Me.lblCodeDot = New System.Windows.Forms.Label
         Me.lblDescriptionDot = New System.Windows.Forms.Label
-        Me.txtDescription = New DrateTix.DralaNor_TextBox
+        Me.txtDescription = New DrateTix.FMerge_TextBox
         Me.lblDescription = New System.Windows.Forms.Label
         Me.lblSubCategoryCode = New System.Windows.Forms.Label
-        Me.dgvSubCategory = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.dgvSubCategory = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.lblCOA = New System.Windows.Forms.Label
-        Me.cboMainCategory = New DrateTix.DralaNor_LookUp
+        Me.cboMainCategory = New DrateTix.FMerge_LookUp
         Me.lblMainCatDot = New System.Windows.Forms.Label
         Me.lblMaincategoryCode = New System.Windows.Forms.Label
-        Me.txtCode = New DrateTix.DralaNor_TextBox
+        Me.txtCode = New DrateTix.FMerge_TextBox
         Me.tabInfomation.SuspendLayout()
         Me.tabpSummary.SuspendLayout()
         Me.tabpDetails.SuspendLayout()
@@ -145,7 +145,7 @@ Partial Class Trx_OtherSubCategory
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.DralaNor_TextBox.intDataType.AllCharacter
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(170, 125)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -205,7 +205,7 @@ Partial Class Trx_OtherSubCategory
         Me.cboMainCategory.assemblyName = ""
         Me.cboMainCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboMainCategory.ConnectionString = Nothing
-        Me.cboMainCategory.DataType = DrateTix.DralaNor_LookUp.intDataType.AllCharacter
+        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMainCategory.DecimalPoint = 0
         Me.cboMainCategory.IncludeField = Nothing
         Me.cboMainCategory.IncludeID = False
@@ -214,7 +214,7 @@ Partial Class Trx_OtherSubCategory
         Me.cboMainCategory.MaxLength = Nothing
         Me.cboMainCategory.Name = "cboMainCategory"
         Me.cboMainCategory.OrderBy = Nothing
-        Me.cboMainCategory.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.Setquerry
+        Me.cboMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMainCategory.ReturnValue = Nothing
         Me.cboMainCategory.RowsPerPage = 0
         Me.cboMainCategory.SetQuerry = Nothing
@@ -248,7 +248,7 @@ Partial Class Trx_OtherSubCategory
         'txtCode
         '
         Me.txtCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtCode.DataType = DrateTix.DralaNor_TextBox.intDataType.AllCharacter
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(170, 91)
         Me.txtCode.MaxLength = 8
         Me.txtCode.Name = "txtCode"
@@ -278,11 +278,11 @@ Partial Class Trx_OtherSubCategory
     Friend WithEvents lblCodeDot As System.Windows.Forms.Label
     Friend WithEvents lblDescription As System.Windows.Forms.Label
     Friend WithEvents lblDescriptionDot As System.Windows.Forms.Label
-    Friend WithEvents txtDescription As DrateTix.DralaNor_TextBox
-    Friend WithEvents dgvSubCategory As DrateTix.DralaNor_DataGridViewEntry
+    Friend WithEvents txtDescription As DrateTix.FMerge_TextBox
+    Friend WithEvents dgvSubCategory As DrateTix.FMerge_DataGridViewEntry
     Friend WithEvents lblCOA As System.Windows.Forms.Label
-    Friend WithEvents cboMainCategory As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboMainCategory As DrateTix.FMerge_LookUp
     Friend WithEvents lblMainCatDot As System.Windows.Forms.Label
     Friend WithEvents lblMaincategoryCode As System.Windows.Forms.Label
-    Friend WithEvents txtCode As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtCode As DrateTix.FMerge_TextBox
 End Class

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_OthersComprehensiveIcome
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -271,7 +271,7 @@ Partial Class Trx_OthersComprehensiveIcome
         '
         'txtAggregate
         '
-        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate.Location = New System.Drawing.Point(687, 103)
         Me.txtAggregate.MaxLength = 100
         Me.txtAggregate.Name = "txtAggregate"
@@ -354,7 +354,7 @@ Partial Class Trx_OthersComprehensiveIcome
         'txtOCINo
         '
         Me.txtOCINo.BackColor = System.Drawing.Color.LightYellow
-        Me.txtOCINo.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtOCINo.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtOCINo.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtOCINo.Location = New System.Drawing.Point(161, 103)
         Me.txtOCINo.MaxLength = 20
@@ -458,7 +458,7 @@ Partial Class Trx_OthersComprehensiveIcome
         '
         'txtTotalLocalSubGroupMI
         '
-        Me.txtTotalLocalSubGroupMI.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtTotalLocalSubGroupMI.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalLocalSubGroupMI.Enabled = False
         Me.txtTotalLocalSubGroupMI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalLocalSubGroupMI.Location = New System.Drawing.Point(607, 504)
@@ -470,7 +470,7 @@ Partial Class Trx_OthersComprehensiveIcome
         '
         'txtTotalLocalTax
         '
-        Me.txtTotalLocalTax.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtTotalLocalTax.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalLocalTax.Enabled = False
         Me.txtTotalLocalTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalLocalTax.Location = New System.Drawing.Point(490, 504)
@@ -482,7 +482,7 @@ Partial Class Trx_OthersComprehensiveIcome
         '
         'txtTotalMI
         '
-        Me.txtTotalMI.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtTotalMI.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalMI.Enabled = False
         Me.txtTotalMI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalMI.Location = New System.Drawing.Point(852, 461)
@@ -494,7 +494,7 @@ Partial Class Trx_OthersComprehensiveIcome
         '
         'txtTotalForexSubGroupMI
         '
-        Me.txtTotalForexSubGroupMI.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtTotalForexSubGroupMI.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalForexSubGroupMI.Enabled = False
         Me.txtTotalForexSubGroupMI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalForexSubGroupMI.Location = New System.Drawing.Point(607, 461)
@@ -506,7 +506,7 @@ Partial Class Trx_OthersComprehensiveIcome
         '
         'txtTotalForexTax
         '
-        Me.txtTotalForexTax.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtTotalForexTax.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalForexTax.Enabled = False
         Me.txtTotalForexTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalForexTax.Location = New System.Drawing.Point(488, 461)
@@ -518,7 +518,7 @@ Partial Class Trx_OthersComprehensiveIcome
         '
         'txtTotalLocal
         '
-        Me.txtTotalLocal.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtTotalLocal.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalLocal.Enabled = False
         Me.txtTotalLocal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalLocal.Location = New System.Drawing.Point(357, 503)
@@ -530,7 +530,7 @@ Partial Class Trx_OthersComprehensiveIcome
         '
         'txtTotalForex
         '
-        Me.txtTotalForex.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtTotalForex.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalForex.Enabled = False
         Me.txtTotalForex.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalForex.Location = New System.Drawing.Point(356, 461)
@@ -552,7 +552,7 @@ Partial Class Trx_OthersComprehensiveIcome
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemarks.Location = New System.Drawing.Point(72, 461)
         Me.txtRemarks.MaxLength = 500
@@ -575,7 +575,7 @@ Partial Class Trx_OthersComprehensiveIcome
         '
         'txtCurCode
         '
-        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurCode.Enabled = False
         Me.txtCurCode.Location = New System.Drawing.Point(291, 140)
         Me.txtCurCode.Name = "txtCurCode"
@@ -597,7 +597,7 @@ Partial Class Trx_OthersComprehensiveIcome
         'txtCurRate
         '
         Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal_
+        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCurRate.DecimalPoint = 13
         Me.txtCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCurRate.Location = New System.Drawing.Point(687, 128)
@@ -609,7 +609,7 @@ Partial Class Trx_OthersComprehensiveIcome
         '
         'txtCurDesc
         '
-        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurDesc.Enabled = False
         Me.txtCurDesc.Location = New System.Drawing.Point(365, 140)
         Me.txtCurDesc.Name = "txtCurDesc"

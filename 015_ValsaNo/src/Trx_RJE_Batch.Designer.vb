@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_RJE_Batch
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -193,7 +193,7 @@ Partial Class Trx_RJE_Batch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SelectedIndexChange
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -230,7 +230,7 @@ Partial Class Trx_RJE_Batch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ComboBox
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -319,7 +319,7 @@ Partial Class Trx_RJE_Batch
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SelectedIndexChange
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -435,7 +435,7 @@ Partial Class Trx_RJE_Batch
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SelectedIndexChange
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -483,7 +483,7 @@ Partial Class Trx_RJE_Batch
         Me.cboGrpAllocateSegment.MaxLength = Nothing
         Me.cboGrpAllocateSegment.Name = "cboGrpAllocateSegment"
         Me.cboGrpAllocateSegment.OrderBy = Nothing
-        Me.cboGrpAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SelectedIndexChange
+        Me.cboGrpAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGrpAllocateSegment.ReturnValue = Nothing
         Me.cboGrpAllocateSegment.RowsPerPage = 0
         Me.cboGrpAllocateSegment.SetQuerry = Nothing
@@ -520,7 +520,7 @@ Partial Class Trx_RJE_Batch
         Me.cboEntityAllocateSegment.MaxLength = Nothing
         Me.cboEntityAllocateSegment.Name = "cboEntityAllocateSegment"
         Me.cboEntityAllocateSegment.OrderBy = Nothing
-        Me.cboEntityAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SelectedIndexChange
+        Me.cboEntityAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntityAllocateSegment.ReturnValue = Nothing
         Me.cboEntityAllocateSegment.RowsPerPage = 0
         Me.cboEntityAllocateSegment.SetQuerry = Nothing

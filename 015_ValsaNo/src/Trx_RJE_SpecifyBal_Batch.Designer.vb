@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_RJE_SpecifyBal_Batch
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -207,7 +207,7 @@ Partial Class Trx_RJE_SpecifyBal_Batch
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.XString
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Location = New System.Drawing.Point(130, 61)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True
@@ -264,7 +264,7 @@ Partial Class Trx_RJE_SpecifyBal_Batch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.XString
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -273,7 +273,7 @@ Partial Class Trx_RJE_SpecifyBal_Batch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Manual
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -311,7 +311,7 @@ Partial Class Trx_RJE_SpecifyBal_Batch
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.XString
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -320,7 +320,7 @@ Partial Class Trx_RJE_SpecifyBal_Batch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.JoinActuals
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -365,7 +365,7 @@ Partial Class Trx_RJE_SpecifyBal_Batch
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.XString
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -374,7 +374,7 @@ Partial Class Trx_RJE_SpecifyBal_Batch
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Manual
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -395,8 +395,8 @@ Partial Class Trx_RJE_SpecifyBal_Batch
         '
         'numAddAvrRate
         '
-        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.YesButForPercentage
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.XDecimal
+        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddAvrRate.Location = New System.Drawing.Point(684, 220)
@@ -410,7 +410,7 @@ Partial Class Trx_RJE_SpecifyBal_Batch
         '
         'numAddAvrDesc
         '
-        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.XString
+        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrDesc.Enabled = False
         Me.numAddAvrDesc.Location = New System.Drawing.Point(533, 220)
         Me.numAddAvrDesc.Name = "numAddAvrDesc"
@@ -421,7 +421,7 @@ Partial Class Trx_RJE_SpecifyBal_Batch
         '
         'numAddAvrCode
         '
-        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.XString
+        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrCode.Enabled = False
         Me.numAddAvrCode.Location = New System.Drawing.Point(466, 220)
         Me.numAddAvrCode.Name = "numAddAvrCode"
@@ -442,8 +442,8 @@ Partial Class Trx_RJE_SpecifyBal_Batch
         '
         'numAddCloRate
         '
-        Me.numAddCloRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.YesButForPercentage
-        Me.numAddCloRate.DataType = DrateTix.FMerge_NumberBox.intDataType.XDecimal
+        Me.numAddCloRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAddCloRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddCloRate.DecimalPoint = 13
         Me.numAddCloRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddCloRate.Location = New System.Drawing.Point(684, 246)
@@ -457,7 +457,7 @@ Partial Class Trx_RJE_SpecifyBal_Batch
         '
         'numAddCloDesc
         '
-        Me.numAddCloDesc.DataType = DrateTix.FMerge_TextBox.intDataType.XString
+        Me.numAddCloDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddCloDesc.Enabled = False
         Me.numAddCloDesc.Location = New System.Drawing.Point(533, 246)
         Me.numAddCloDesc.Name = "numAddCloDesc"
@@ -468,7 +468,7 @@ Partial Class Trx_RJE_SpecifyBal_Batch
         '
         'numAddCloCode
         '
-        Me.numAddCloCode.DataType = DrateTix.FMerge_TextBox.intDataType.XString
+        Me.numAddCloCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddCloCode.Enabled = False
         Me.numAddCloCode.Location = New System.Drawing.Point(466, 246)
         Me.numAddCloCode.Name = "numAddCloCode"

@@ -156,7 +156,7 @@ Partial Class Trx_RJE_SpecifyBal_Entry
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text_Value
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -165,7 +165,7 @@ Partial Class Trx_RJE_SpecifyBal_Entry
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Fixed_Sql_StoreProcedure
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -192,7 +192,7 @@ Partial Class Trx_RJE_SpecifyBal_Entry
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text_Value
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -201,7 +201,7 @@ Partial Class Trx_RJE_SpecifyBal_Entry
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Local_BSForm_DataGrid
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -243,9 +243,9 @@ Partial Class Trx_RJE_SpecifyBal_Entry
         '
         'numAddAvrRate
         '
-        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative_Enable
+        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numAddAvrRate.BackColor = System.Drawing.Color.White
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Rate
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
         Me.numAddAvrRate.Enabled = False
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -261,7 +261,7 @@ Partial Class Trx_RJE_SpecifyBal_Entry
         '
         'numAddAvrDesc
         '
-        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrDesc.Enabled = False
         Me.numAddAvrDesc.Location = New System.Drawing.Point(845, 55)
         Me.numAddAvrDesc.Name = "numAddAvrDesc"
@@ -272,7 +272,7 @@ Partial Class Trx_RJE_SpecifyBal_Entry
         '
         'numAddAvrCode
         '
-        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrCode.Enabled = False
         Me.numAddAvrCode.Location = New System.Drawing.Point(778, 54)
         Me.numAddAvrCode.Name = "numAddAvrCode"
@@ -312,9 +312,9 @@ Partial Class Trx_RJE_SpecifyBal_Entry
         '
         'numAddCloRate
         '
-        Me.numAddCloRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative_Enable
+        Me.numAddCloRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numAddCloRate.BackColor = System.Drawing.Color.White
-        Me.numAddCloRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Rate
+        Me.numAddCloRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddCloRate.DecimalPoint = 13
         Me.numAddCloRate.Enabled = False
         Me.numAddCloRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -328,7 +328,7 @@ Partial Class Trx_RJE_SpecifyBal_Entry
         '
         'numAddCloDesc
         '
-        Me.numAddCloDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAddCloDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddCloDesc.Enabled = False
         Me.numAddCloDesc.Location = New System.Drawing.Point(845, 81)
         Me.numAddCloDesc.Name = "numAddCloDesc"
@@ -339,7 +339,7 @@ Partial Class Trx_RJE_SpecifyBal_Entry
         '
         'numAddCloCode
         '
-        Me.numAddCloCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAddCloCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddCloCode.Enabled = False
         Me.numAddCloCode.Location = New System.Drawing.Point(778, 80)
         Me.numAddCloCode.Name = "numAddCloCode"

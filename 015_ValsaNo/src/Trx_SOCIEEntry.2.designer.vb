@@ -1,5 +1,5 @@
 Partial Class Trx_SOCIEEntry
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents tabpOCITranx As System.Windows.Forms.TabPage
     Friend WithEvents bpnlOCITranx As VbPowerPack.BlendPanel

@@ -285,7 +285,7 @@ Partial Public Class Trx_SOCIEEntry
 
                     Dim sCatType As String = ""
                     If Trim(cboMainCat.Text) <> "" Then
-                        sCatType = cboMainCat.get_Text("Fin_SOCIE_CategoryType")
+                        sCatType = cboMainCat.Text("Fin_SOCIE_CategoryType")
                     End If
                     If sCatType <> "" Then
                         ' P/L entry is opened only for these two category types, and only if the
@@ -339,7 +339,7 @@ Partial Public Class Trx_SOCIEEntry
             ' The brought-forward and carried-forward balances are fetched again for the current
             ' period, group, entity and sub-category, and the reconciliation is recomputed after
             ' them.
-            .gf_ReconcilationMovement(txtTotalBalBF, txtBalanceCF, cboPeriod.get_Text("Fin_Period_Code"), cboSubCat, cboGroup, cboEntity)
+            .gf_ReconcilationMovement(txtTotalBalBF, txtBalanceCF, cboPeriod.Text("Fin_Period_Code"), cboSubCat, cboGroup, cboEntity)
             ComputeReconcilation()
         End With
 

@@ -10,7 +10,7 @@ Imports DrateTix.FMerge_NumberBox
 
 
 Partial Public Class Trx_SOCIEEntry
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
 
     ''' <summary>

@@ -244,8 +244,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtOCITranxTotal
         '
-        Me.txtOCITranxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtOCITranxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtOCITranxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtOCITranxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtOCITranxTotal.DecimalPoint = 0
         Me.txtOCITranxTotal.Enabled = False
         Me.txtOCITranxTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -315,8 +315,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtSOCIETranxTotal
         '
-        Me.txtSOCIETranxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtSOCIETranxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtSOCIETranxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtSOCIETranxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCIETranxTotal.DecimalPoint = 0
         Me.txtSOCIETranxTotal.Enabled = False
         Me.txtSOCIETranxTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -419,8 +419,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtPLTotal
         '
-        Me.txtPLTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtPLTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtPLTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtPLTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPLTotal.DecimalPoint = 0
         Me.txtPLTotal.Enabled = False
         Me.txtPLTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -468,8 +468,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtPYAdjBFTotal
         '
-        Me.txtPYAdjBFTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtPYAdjBFTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtPYAdjBFTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtPYAdjBFTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPYAdjBFTotal.DecimalPoint = 0
         Me.txtPYAdjBFTotal.Enabled = False
         Me.txtPYAdjBFTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -484,8 +484,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtPYAdjTotal
         '
-        Me.txtPYAdjTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtPYAdjTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtPYAdjTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtPYAdjTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPYAdjTotal.DecimalPoint = 0
         Me.txtPYAdjTotal.Enabled = False
         Me.txtPYAdjTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -622,8 +622,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtTransferTotal
         '
-        Me.txtTransferTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtTransferTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtTransferTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTransferTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTransferTotal.DecimalPoint = 0
         Me.txtTransferTotal.Enabled = False
         Me.txtTransferTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -741,8 +741,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtTotalReconciliation
         '
-        Me.txtTotalReconciliation.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtTotalReconciliation.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtTotalReconciliation.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalReconciliation.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalReconciliation.DecimalPoint = 0
         Me.txtTotalReconciliation.Enabled = False
         Me.txtTotalReconciliation.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -775,8 +775,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtTotalTransfer
         '
-        Me.txtTotalTransfer.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtTotalTransfer.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtTotalTransfer.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalTransfer.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalTransfer.DecimalPoint = 0
         Me.txtTotalTransfer.Enabled = False
         Me.txtTotalTransfer.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -885,8 +885,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtTotalPL
         '
-        Me.txtTotalPL.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtTotalPL.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtTotalPL.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalPL.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalPL.DecimalPoint = 0
         Me.txtTotalPL.Enabled = False
         Me.txtTotalPL.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -900,8 +900,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtTotalSOCIETranx
         '
-        Me.txtTotalSOCIETranx.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtTotalSOCIETranx.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtTotalSOCIETranx.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalSOCIETranx.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalSOCIETranx.DecimalPoint = 0
         Me.txtTotalSOCIETranx.Enabled = False
         Me.txtTotalSOCIETranx.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -915,8 +915,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtTotalOCITranx
         '
-        Me.txtTotalOCITranx.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtTotalOCITranx.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtTotalOCITranx.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalOCITranx.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalOCITranx.DecimalPoint = 0
         Me.txtTotalOCITranx.Enabled = False
         Me.txtTotalOCITranx.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -930,8 +930,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtTotalPYAdj
         '
-        Me.txtTotalPYAdj.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtTotalPYAdj.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtTotalPYAdj.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalPYAdj.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalPYAdj.DecimalPoint = 0
         Me.txtTotalPYAdj.Enabled = False
         Me.txtTotalPYAdj.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -945,8 +945,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtTotalAdjustment
         '
-        Me.txtTotalAdjustment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtTotalAdjustment.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtTotalAdjustment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalAdjustment.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalAdjustment.DecimalPoint = 0
         Me.txtTotalAdjustment.Enabled = False
         Me.txtTotalAdjustment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -960,8 +960,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtBalanceCF
         '
-        Me.txtBalanceCF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtBalanceCF.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtBalanceCF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtBalanceCF.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtBalanceCF.DecimalPoint = 0
         Me.txtBalanceCF.Enabled = False
         Me.txtBalanceCF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -975,8 +975,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtForexCurrentJournalEntries
         '
-        Me.txtForexCurrentJournalEntries.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtForexCurrentJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtForexCurrentJournalEntries.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtForexCurrentJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtForexCurrentJournalEntries.DecimalPoint = 0
         Me.txtForexCurrentJournalEntries.Enabled = False
         Me.txtForexCurrentJournalEntries.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -990,8 +990,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtForexReconTotal
         '
-        Me.txtForexReconTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtForexReconTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtForexReconTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtForexReconTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtForexReconTotal.DecimalPoint = 0
         Me.txtForexReconTotal.Enabled = False
         Me.txtForexReconTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1005,8 +1005,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtForexVariance
         '
-        Me.txtForexVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtForexVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtForexVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtForexVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtForexVariance.DecimalPoint = 0
         Me.txtForexVariance.Enabled = False
         Me.txtForexVariance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1020,8 +1020,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtForexTBEndPeriod
         '
-        Me.txtForexTBEndPeriod.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtForexTBEndPeriod.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtForexTBEndPeriod.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtForexTBEndPeriod.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtForexTBEndPeriod.DecimalPoint = 0
         Me.txtForexTBEndPeriod.Enabled = False
         Me.txtForexTBEndPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1035,8 +1035,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtForexJournalEntries
         '
-        Me.txtForexJournalEntries.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtForexJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtForexJournalEntries.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtForexJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtForexJournalEntries.DecimalPoint = 0
         Me.txtForexJournalEntries.Enabled = False
         Me.txtForexJournalEntries.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1050,8 +1050,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtTotalBalBF
         '
-        Me.txtTotalBalBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtTotalBalBF.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtTotalBalBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalBalBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalBalBF.DecimalPoint = 0
         Me.txtTotalBalBF.Enabled = False
         Me.txtTotalBalBF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1065,8 +1065,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtVariance
         '
-        Me.txtVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtVariance.DecimalPoint = 0
         Me.txtVariance.Enabled = False
         Me.txtVariance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1167,7 +1167,7 @@ Partial Class Trx_SOCIEEntry
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -1176,7 +1176,7 @@ Partial Class Trx_SOCIEEntry
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DataBinding
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -1203,7 +1203,7 @@ Partial Class Trx_SOCIEEntry
         Me.cboGroup.assemblyName = "ObreRix"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -1212,7 +1212,7 @@ Partial Class Trx_SOCIEEntry
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DataBinding
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -1239,7 +1239,7 @@ Partial Class Trx_SOCIEEntry
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -1248,7 +1248,7 @@ Partial Class Trx_SOCIEEntry
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -1275,7 +1275,7 @@ Partial Class Trx_SOCIEEntry
         Me.cboMainCat.assemblyName = "ValsaNo"
         Me.cboMainCat.BackColor = System.Drawing.Color.Transparent
         Me.cboMainCat.ConnectionString = Nothing
-        Me.cboMainCat.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboMainCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMainCat.DecimalPoint = 0
         Me.cboMainCat.IncludeField = Nothing
         Me.cboMainCat.IncludeID = False
@@ -1284,7 +1284,7 @@ Partial Class Trx_SOCIEEntry
         Me.cboMainCat.MaxLength = Nothing
         Me.cboMainCat.Name = "cboMainCat"
         Me.cboMainCat.OrderBy = Nothing
-        Me.cboMainCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DataBinding
+        Me.cboMainCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMainCat.ReturnValue = Nothing
         Me.cboMainCat.RowsPerPage = 0
         Me.cboMainCat.SetQuerry = Nothing
@@ -1311,7 +1311,7 @@ Partial Class Trx_SOCIEEntry
         Me.cboSubCat.assemblyName = "ValsaNo"
         Me.cboSubCat.BackColor = System.Drawing.Color.Transparent
         Me.cboSubCat.ConnectionString = Nothing
-        Me.cboSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.FMerge_String
+        Me.cboSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSubCat.DecimalPoint = 0
         Me.cboSubCat.IncludeField = Nothing
         Me.cboSubCat.IncludeID = False
@@ -1320,7 +1320,7 @@ Partial Class Trx_SOCIEEntry
         Me.cboSubCat.MaxLength = Nothing
         Me.cboSubCat.Name = "cboSubCat"
         Me.cboSubCat.OrderBy = Nothing
-        Me.cboSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DataBinding
+        Me.cboSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSubCat.ReturnValue = Nothing
         Me.cboSubCat.RowsPerPage = 0
         Me.cboSubCat.SetQuerry = Nothing
@@ -1371,8 +1371,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtTotal
         '
-        Me.txtTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotal.DecimalPoint = 0
         Me.txtTotal.Enabled = False
         Me.txtTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1385,8 +1385,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtReconTotal
         '
-        Me.txtReconTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtReconTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtReconTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtReconTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtReconTotal.DecimalPoint = 0
         Me.txtReconTotal.Enabled = False
         Me.txtReconTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1408,8 +1408,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtBeginTotal
         '
-        Me.txtBeginTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtBeginTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtBeginTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtBeginTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtBeginTotal.DecimalPoint = 0
         Me.txtBeginTotal.Enabled = False
         Me.txtBeginTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1422,8 +1422,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtEndJournalEntries
         '
-        Me.txtEndJournalEntries.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtEndJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtEndJournalEntries.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtEndJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtEndJournalEntries.DecimalPoint = 0
         Me.txtEndJournalEntries.Enabled = False
         Me.txtEndJournalEntries.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1436,8 +1436,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtEndTotal
         '
-        Me.txtEndTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtEndTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtEndTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtEndTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtEndTotal.DecimalPoint = 0
         Me.txtEndTotal.Enabled = False
         Me.txtEndTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1450,8 +1450,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtOpenDisposal
         '
-        Me.txtOpenDisposal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtOpenDisposal.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtOpenDisposal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtOpenDisposal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtOpenDisposal.DecimalPoint = 0
         Me.txtOpenDisposal.Enabled = False
         Me.txtOpenDisposal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1474,8 +1474,8 @@ Partial Class Trx_SOCIEEntry
         '
         'txtBeginDisposal
         '
-        Me.txtBeginDisposal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtBeginDisposal.DataType = DrateTix.FMerge_NumberBox.intDataType.FMerge_Number
+        Me.txtBeginDisposal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtBeginDisposal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtBeginDisposal.DecimalPoint = 0
         Me.txtBeginDisposal.Enabled = False
         Me.txtBeginDisposal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

@@ -2,7 +2,7 @@ Imports FMergeBusiness
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class Trx_SOCIEEntry
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer

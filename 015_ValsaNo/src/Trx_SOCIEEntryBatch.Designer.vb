@@ -116,7 +116,7 @@ Partial Class Trx_SOCIEEntryBatch
         Me.cboSOCIETemptSource.assemblyName = "ObreRix"
         Me.cboSOCIETemptSource.BackColor = System.Drawing.Color.Transparent
         Me.cboSOCIETemptSource.ConnectionString = Nothing
-        Me.cboSOCIETemptSource.DataType = DrateTix.FMerge_LookUp.intDataType.text
+        Me.cboSOCIETemptSource.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSOCIETemptSource.DecimalPoint = 0
         Me.cboSOCIETemptSource.IncludeField = Nothing
         Me.cboSOCIETemptSource.IncludeID = False
@@ -125,7 +125,7 @@ Partial Class Trx_SOCIEEntryBatch
         Me.cboSOCIETemptSource.MaxLength = Nothing
         Me.cboSOCIETemptSource.Name = "cboSOCIETemptSource"
         Me.cboSOCIETemptSource.OrderBy = Nothing
-        Me.cboSOCIETemptSource.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.normal
+        Me.cboSOCIETemptSource.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSOCIETemptSource.ReturnValue = Nothing
         Me.cboSOCIETemptSource.RowsPerPage = 0
         Me.cboSOCIETemptSource.SetQuerry = Nothing
@@ -174,7 +174,7 @@ Partial Class Trx_SOCIEEntryBatch
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -183,7 +183,7 @@ Partial Class Trx_SOCIEEntryBatch
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.normal
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -210,7 +210,7 @@ Partial Class Trx_SOCIEEntryBatch
         Me.cboGroup.assemblyName = "ObreRix"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.text
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -219,7 +219,7 @@ Partial Class Trx_SOCIEEntryBatch
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.normal
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -256,7 +256,7 @@ Partial Class Trx_SOCIEEntryBatch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.text
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -265,7 +265,7 @@ Partial Class Trx_SOCIEEntryBatch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.normal
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -314,7 +314,7 @@ Partial Class Trx_SOCIEEntryBatch
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.text
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -323,7 +323,7 @@ Partial Class Trx_SOCIEEntryBatch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.complex
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing

@@ -142,7 +142,7 @@ Partial Class Trx_SOCIEEntry_Template
         Me.cboSubCat.assemblyName = "ValsaNo"
         Me.cboSubCat.BackColor = System.Drawing.Color.Transparent
         Me.cboSubCat.ConnectionString = Nothing
-        Me.cboSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.IsString
+        Me.cboSubCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSubCat.DecimalPoint = 0
         Me.cboSubCat.IncludeField = Nothing
         Me.cboSubCat.IncludeID = False
@@ -151,7 +151,7 @@ Partial Class Trx_SOCIEEntry_Template
         Me.cboSubCat.MaxLength = Nothing
         Me.cboSubCat.Name = "cboSubCat"
         Me.cboSubCat.OrderBy = Nothing
-        Me.cboSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Setup
+        Me.cboSubCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSubCat.ReturnValue = Nothing
         Me.cboSubCat.RowsPerPage = 0
         Me.cboSubCat.SetQuerry = Nothing
@@ -178,7 +178,7 @@ Partial Class Trx_SOCIEEntry_Template
         Me.cboMainCat.assemblyName = "ValsaNo"
         Me.cboMainCat.BackColor = System.Drawing.Color.Transparent
         Me.cboMainCat.ConnectionString = Nothing
-        Me.cboMainCat.DataType = DrateTix.FMerge_LookUp.intDataType.IsString
+        Me.cboMainCat.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMainCat.DecimalPoint = 0
         Me.cboMainCat.IncludeField = Nothing
         Me.cboMainCat.IncludeID = False
@@ -187,7 +187,7 @@ Partial Class Trx_SOCIEEntry_Template
         Me.cboMainCat.MaxLength = Nothing
         Me.cboMainCat.Name = "cboMainCat"
         Me.cboMainCat.OrderBy = Nothing
-        Me.cboMainCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Setup
+        Me.cboMainCat.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMainCat.ReturnValue = Nothing
         Me.cboMainCat.RowsPerPage = 0
         Me.cboMainCat.SetQuerry = Nothing
@@ -233,8 +233,8 @@ Partial Class Trx_SOCIEEntry_Template
         '
         'txtOCITranxTotal
         '
-        Me.txtOCITranxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.None
-        Me.txtOCITranxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtOCITranxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtOCITranxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtOCITranxTotal.DecimalPoint = 0
         Me.txtOCITranxTotal.Enabled = False
         Me.txtOCITranxTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -293,8 +293,8 @@ Partial Class Trx_SOCIEEntry_Template
         '
         'txtSOCIETranxTotal
         '
-        Me.txtSOCIETranxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.None
-        Me.txtSOCIETranxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtSOCIETranxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtSOCIETranxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtSOCIETranxTotal.DecimalPoint = 0
         Me.txtSOCIETranxTotal.Enabled = False
         Me.txtSOCIETranxTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -353,8 +353,8 @@ Partial Class Trx_SOCIEEntry_Template
         '
         'txtPYAdjBFTotal
         '
-        Me.txtPYAdjBFTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.None
-        Me.txtPYAdjBFTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtPYAdjBFTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtPYAdjBFTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPYAdjBFTotal.DecimalPoint = 0
         Me.txtPYAdjBFTotal.Enabled = False
         Me.txtPYAdjBFTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -369,8 +369,8 @@ Partial Class Trx_SOCIEEntry_Template
         '
         'txtPYAdjTotal
         '
-        Me.txtPYAdjTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.None
-        Me.txtPYAdjTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtPYAdjTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtPYAdjTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPYAdjTotal.DecimalPoint = 0
         Me.txtPYAdjTotal.Enabled = False
         Me.txtPYAdjTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -438,8 +438,8 @@ Partial Class Trx_SOCIEEntry_Template
         '
         'txtTransferTotal
         '
-        Me.txtTransferTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.None
-        Me.txtTransferTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtTransferTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTransferTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTransferTotal.DecimalPoint = 0
         Me.txtTransferTotal.Enabled = False
         Me.txtTransferTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -495,7 +495,7 @@ Partial Class Trx_SOCIEEntry_Template
         '
         'txtDescription
         '
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.IsString
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(161, 51)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -514,7 +514,7 @@ Partial Class Trx_SOCIEEntry_Template
         '
         'txtCode
         '
-        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.IsString
+        Me.txtCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCode.Location = New System.Drawing.Point(161, 29)
         Me.txtCode.MaxLength = 20
         Me.txtCode.Name = "txtCode"
@@ -529,7 +529,7 @@ Partial Class Trx_SOCIEEntry_Template
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.IsString
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -538,7 +538,7 @@ Partial Class Trx_SOCIEEntry_Template
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Setup
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -565,7 +565,7 @@ Partial Class Trx_SOCIEEntry_Template
         Me.cboGroup.assemblyName = "ObreRix"
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.IsString
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -574,7 +574,7 @@ Partial Class Trx_SOCIEEntry_Template
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Setup
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing

@@ -2,7 +2,7 @@ Imports FMergeBusiness
 Imports FMergeBusiness.clsData
 
 Public Class Trx_SOPLInvtAdj
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Properties"
     Private pclsTrxSOPLInvtAdj As New clsTrxSOPLInvtAdj

@@ -148,7 +148,7 @@ Partial Class Trx_SOPLInvtAdj_Batch
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.NotSet
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(627, 61)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -175,7 +175,7 @@ Partial Class Trx_SOPLInvtAdj_Batch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.NotSet
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -184,7 +184,7 @@ Partial Class Trx_SOPLInvtAdj_Batch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NotSet
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -212,7 +212,7 @@ Partial Class Trx_SOPLInvtAdj_Batch
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.NotSet
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -221,7 +221,7 @@ Partial Class Trx_SOPLInvtAdj_Batch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FinancialPeriod
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -301,7 +301,7 @@ Partial Class Trx_SOPLInvtAdj_Batch
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.NotSet
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -310,7 +310,7 @@ Partial Class Trx_SOPLInvtAdj_Batch
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NotSet
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -387,7 +387,7 @@ Partial Class Trx_SOPLInvtAdj_Batch
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.NotSet
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -396,7 +396,7 @@ Partial Class Trx_SOPLInvtAdj_Batch
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NotSet
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -436,7 +436,7 @@ Partial Class Trx_SOPLInvtAdj_Batch
         Me.cboGrpAllocateSegment.assemblyName = ""
         Me.cboGrpAllocateSegment.BackColor = System.Drawing.Color.Transparent
         Me.cboGrpAllocateSegment.ConnectionString = Nothing
-        Me.cboGrpAllocateSegment.DataType = DrateTix.FMerge_LookUp.intDataType.NotSet
+        Me.cboGrpAllocateSegment.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGrpAllocateSegment.DecimalPoint = 0
         Me.cboGrpAllocateSegment.IncludeField = Nothing
         Me.cboGrpAllocateSegment.IncludeID = False
@@ -445,7 +445,7 @@ Partial Class Trx_SOPLInvtAdj_Batch
         Me.cboGrpAllocateSegment.MaxLength = Nothing
         Me.cboGrpAllocateSegment.Name = "cboGrpAllocateSegment"
         Me.cboGrpAllocateSegment.OrderBy = Nothing
-        Me.cboGrpAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NotSet
+        Me.cboGrpAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGrpAllocateSegment.ReturnValue = Nothing
         Me.cboGrpAllocateSegment.RowsPerPage = 0
         Me.cboGrpAllocateSegment.SetQuerry = Nothing
@@ -472,7 +472,7 @@ Partial Class Trx_SOPLInvtAdj_Batch
         Me.cboEntityAllocateSegment.assemblyName = ""
         Me.cboEntityAllocateSegment.BackColor = System.Drawing.Color.Transparent
         Me.cboEntityAllocateSegment.ConnectionString = Nothing
-        Me.cboEntityAllocateSegment.DataType = DrateTix.FMerge_LookUp.intDataType.NotSet
+        Me.cboEntityAllocateSegment.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntityAllocateSegment.DecimalPoint = 0
         Me.cboEntityAllocateSegment.Enabled = False
         Me.cboEntityAllocateSegment.IncludeField = Nothing
@@ -482,7 +482,7 @@ Partial Class Trx_SOPLInvtAdj_Batch
         Me.cboEntityAllocateSegment.MaxLength = Nothing
         Me.cboEntityAllocateSegment.Name = "cboEntityAllocateSegment"
         Me.cboEntityAllocateSegment.OrderBy = Nothing
-        Me.cboEntityAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NotSet
+        Me.cboEntityAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntityAllocateSegment.ReturnValue = Nothing
         Me.cboEntityAllocateSegment.RowsPerPage = 0
         Me.cboEntityAllocateSegment.SetQuerry = Nothing

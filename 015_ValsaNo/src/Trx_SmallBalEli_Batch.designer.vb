@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_SmallBalEli_Batch
-    Inherits ValsaNo.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -214,7 +214,7 @@ Partial Class Trx_SmallBalEli_Batch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NonHeader
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -251,7 +251,7 @@ Partial Class Trx_SmallBalEli_Batch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Header
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -340,7 +340,7 @@ Partial Class Trx_SmallBalEli_Batch
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NonHeader
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -426,7 +426,7 @@ Partial Class Trx_SmallBalEli_Batch
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NonHeader
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -475,7 +475,7 @@ Partial Class Trx_SmallBalEli_Batch
         Me.cboGrpAllocateSegment.MaxLength = Nothing
         Me.cboGrpAllocateSegment.Name = "cboGrpAllocateSegment"
         Me.cboGrpAllocateSegment.OrderBy = Nothing
-        Me.cboGrpAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NonHeader
+        Me.cboGrpAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGrpAllocateSegment.ReturnValue = Nothing
         Me.cboGrpAllocateSegment.RowsPerPage = 0
         Me.cboGrpAllocateSegment.SetQuerry = Nothing
@@ -512,7 +512,7 @@ Partial Class Trx_SmallBalEli_Batch
         Me.cboEntityAllocateSegment.MaxLength = Nothing
         Me.cboEntityAllocateSegment.Name = "cboEntityAllocateSegment"
         Me.cboEntityAllocateSegment.OrderBy = Nothing
-        Me.cboEntityAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NonHeader
+        Me.cboEntityAllocateSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntityAllocateSegment.ReturnValue = Nothing
         Me.cboEntityAllocateSegment.RowsPerPage = 0
         Me.cboEntityAllocateSegment.SetQuerry = Nothing
@@ -548,7 +548,7 @@ Partial Class Trx_SmallBalEli_Batch
         Me.cboAccType.MaxLength = Nothing
         Me.cboAccType.Name = "cboAccType"
         Me.cboAccType.OrderBy = Nothing
-        Me.cboAccType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NonHeader
+        Me.cboAccType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAccType.ReturnValue = Nothing
         Me.cboAccType.RowsPerPage = 0
         Me.cboAccType.SetQuerry = Nothing
@@ -584,7 +584,7 @@ Partial Class Trx_SmallBalEli_Batch
         Me.cboPostAccCode.MaxLength = Nothing
         Me.cboPostAccCode.Name = "cboPostAccCode"
         Me.cboPostAccCode.OrderBy = Nothing
-        Me.cboPostAccCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NonHeader
+        Me.cboPostAccCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPostAccCode.ReturnValue = Nothing
         Me.cboPostAccCode.RowsPerPage = 0
         Me.cboPostAccCode.SetQuerry = Nothing
@@ -620,7 +620,7 @@ Partial Class Trx_SmallBalEli_Batch
         Me.cboExclList.MaxLength = Nothing
         Me.cboExclList.Name = "cboExclList"
         Me.cboExclList.OrderBy = Nothing
-        Me.cboExclList.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NonHeader
+        Me.cboExclList.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboExclList.ReturnValue = Nothing
         Me.cboExclList.RowsPerPage = 0
         Me.cboExclList.SetQuerry = Nothing
@@ -641,8 +641,8 @@ Partial Class Trx_SmallBalEli_Batch
         '
         'txtMinThres
         '
-        Me.txtMinThres.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.WithoutParentheses
-        Me.txtMinThres.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal_Value
+        Me.txtMinThres.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMinThres.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMinThres.DecimalPoint = 0
         Me.txtMinThres.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtMinThres.Location = New System.Drawing.Point(627, 130)
@@ -654,8 +654,8 @@ Partial Class Trx_SmallBalEli_Batch
         '
         'txtMaxThres
         '
-        Me.txtMaxThres.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.WithParentheses
-        Me.txtMaxThres.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal_Value
+        Me.txtMaxThres.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMaxThres.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMaxThres.DecimalPoint = 0
         Me.txtMaxThres.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtMaxThres.Location = New System.Drawing.Point(627, 154)

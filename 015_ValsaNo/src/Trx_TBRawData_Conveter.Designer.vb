@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_TBRawData_Conveter
-    Inherits ValsaNo.bsFormSingle
+    Inherits DrateTix.bsFormSingle
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -208,7 +208,7 @@ Partial Class Trx_TBRawData_Conveter
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookupByTable
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -245,7 +245,7 @@ Partial Class Trx_TBRawData_Conveter
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookupByView
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -473,8 +473,8 @@ Partial Class Trx_TBRawData_Conveter
         '
         'txtMaxThres
         '
-        Me.txtMaxThres.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Both
-        Me.txtMaxThres.DataType = DrateTix.FMerge_NumberBox.intDataType.Float
+        Me.txtMaxThres.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMaxThres.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMaxThres.DecimalPoint = 2
         Me.txtMaxThres.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtMaxThres.Location = New System.Drawing.Point(710, 187)
@@ -487,7 +487,7 @@ Partial Class Trx_TBRawData_Conveter
         'txtMinThres
         '
         Me.txtMinThres.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtMinThres.DataType = DrateTix.FMerge_NumberBox.intDataType.Float
+        Me.txtMinThres.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMinThres.DecimalPoint = 2
         Me.txtMinThres.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtMinThres.Location = New System.Drawing.Point(710, 163)
@@ -542,8 +542,8 @@ Partial Class Trx_TBRawData_Conveter
         '
         'txtStartRow
         '
-        Me.txtStartRow.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Both
-        Me.txtStartRow.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtStartRow.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtStartRow.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtStartRow.DecimalPoint = 0
         Me.txtStartRow.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtStartRow.Location = New System.Drawing.Point(101, 142)

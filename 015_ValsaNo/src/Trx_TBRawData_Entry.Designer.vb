@@ -186,7 +186,7 @@ Partial Class Trx_TBRawData_Entry
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.StringType
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -195,7 +195,7 @@ Partial Class Trx_TBRawData_Entry
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SingleTable
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -222,7 +222,7 @@ Partial Class Trx_TBRawData_Entry
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.StringType
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -231,7 +231,7 @@ Partial Class Trx_TBRawData_Entry
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Period
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -306,7 +306,7 @@ Partial Class Trx_TBRawData_Entry
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemarks.Location = New System.Drawing.Point(70, 264)
         Me.txtRemarks.MaxLength = 500
@@ -340,8 +340,8 @@ Partial Class Trx_TBRawData_Entry
         '
         'txtTBNet
         '
-        Me.txtTBNet.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NoNegative
-        Me.txtTBNet.DataType = DrateTix.FMerge_NumberBox.intDataType.IntegerType
+        Me.txtTBNet.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTBNet.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtTBNet.DecimalPoint = 0
         Me.txtTBNet.Enabled = False
         Me.txtTBNet.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -355,8 +355,8 @@ Partial Class Trx_TBRawData_Entry
         '
         'txtTBCredit
         '
-        Me.txtTBCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NoNegative
-        Me.txtTBCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.IntegerType
+        Me.txtTBCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTBCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtTBCredit.DecimalPoint = 0
         Me.txtTBCredit.Enabled = False
         Me.txtTBCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -370,8 +370,8 @@ Partial Class Trx_TBRawData_Entry
         '
         'txtTBDebit
         '
-        Me.txtTBDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NoNegative
-        Me.txtTBDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.IntegerType
+        Me.txtTBDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTBDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtTBDebit.DecimalPoint = 0
         Me.txtTBDebit.Enabled = False
         Me.txtTBDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -628,7 +628,7 @@ Partial Class Trx_TBRawData_Entry
         Me.cboVersion.assemblyName = ""
         Me.cboVersion.BackColor = System.Drawing.Color.Transparent
         Me.cboVersion.ConnectionString = Nothing
-        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.StringType
+        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboVersion.DecimalPoint = 0
         Me.cboVersion.IncludeField = Nothing
         Me.cboVersion.IncludeID = False
@@ -637,7 +637,7 @@ Partial Class Trx_TBRawData_Entry
         Me.cboVersion.MaxLength = Nothing
         Me.cboVersion.Name = "cboVersion"
         Me.cboVersion.OrderBy = Nothing
-        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SingleTable
+        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboVersion.ReturnValue = Nothing
         Me.cboVersion.RowsPerPage = 0
         Me.cboVersion.SetQuerry = Nothing
@@ -687,7 +687,7 @@ Partial Class Trx_TBRawData_Entry
         Me.cboEffectivePeriod.assemblyName = "ObreRix"
         Me.cboEffectivePeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboEffectivePeriod.ConnectionString = Nothing
-        Me.cboEffectivePeriod.DataType = DrateTix.FMerge_LookUp.intDataType.StringType
+        Me.cboEffectivePeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEffectivePeriod.DecimalPoint = 0
         Me.cboEffectivePeriod.IncludeField = Nothing
         Me.cboEffectivePeriod.IncludeID = False
@@ -696,7 +696,7 @@ Partial Class Trx_TBRawData_Entry
         Me.cboEffectivePeriod.MaxLength = Nothing
         Me.cboEffectivePeriod.Name = "cboEffectivePeriod"
         Me.cboEffectivePeriod.OrderBy = Nothing
-        Me.cboEffectivePeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SingleTable
+        Me.cboEffectivePeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEffectivePeriod.ReturnValue = Nothing
         Me.cboEffectivePeriod.RowsPerPage = 0
         Me.cboEffectivePeriod.SetQuerry = Nothing
@@ -728,7 +728,7 @@ Partial Class Trx_TBRawData_Entry
         '
         'txtEffectiveYear
         '
-        Me.txtEffectiveYear.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtEffectiveYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEffectiveYear.Enabled = False
         Me.txtEffectiveYear.Location = New System.Drawing.Point(68, 49)
         Me.txtEffectiveYear.MaxLength = 255
@@ -759,9 +759,9 @@ Partial Class Trx_TBRawData_Entry
         '
         'numAddCloRate
         '
-        Me.numAddCloRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numAddCloRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numAddCloRate.BackColor = System.Drawing.Color.White
-        Me.numAddCloRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalType
+        Me.numAddCloRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddCloRate.DecimalPoint = 13
         Me.numAddCloRate.Enabled = False
         Me.numAddCloRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -775,7 +775,7 @@ Partial Class Trx_TBRawData_Entry
         '
         'numAddCloDesc
         '
-        Me.numAddCloDesc.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.numAddCloDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddCloDesc.Enabled = False
         Me.numAddCloDesc.Location = New System.Drawing.Point(719, 74)
         Me.numAddCloDesc.Name = "numAddCloDesc"
@@ -786,7 +786,7 @@ Partial Class Trx_TBRawData_Entry
         '
         'numAddCloCode
         '
-        Me.numAddCloCode.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.numAddCloCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddCloCode.Enabled = False
         Me.numAddCloCode.Location = New System.Drawing.Point(817, 74)
         Me.numAddCloCode.Name = "numAddCloCode"
@@ -807,9 +807,9 @@ Partial Class Trx_TBRawData_Entry
         '
         'numAddAvrRate
         '
-        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numAddAvrRate.BackColor = System.Drawing.Color.White
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalType
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
         Me.numAddAvrRate.Enabled = False
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -823,7 +823,7 @@ Partial Class Trx_TBRawData_Entry
         '
         'numAddAvrDesc
         '
-        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrDesc.Enabled = False
         Me.numAddAvrDesc.Location = New System.Drawing.Point(786, 49)
         Me.numAddAvrDesc.Name = "numAddAvrDesc"
@@ -834,7 +834,7 @@ Partial Class Trx_TBRawData_Entry
         '
         'numAddAvrCode
         '
-        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrCode.Enabled = False
         Me.numAddAvrCode.Location = New System.Drawing.Point(719, 48)
         Me.numAddAvrCode.Name = "numAddAvrCode"

@@ -179,7 +179,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -188,7 +188,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -215,7 +215,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -224,7 +224,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoreProcedure
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -299,7 +299,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         '
         'txtRemarks
         '
-        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemarks.Location = New System.Drawing.Point(70, 264)
         Me.txtRemarks.MaxLength = 500
@@ -333,8 +333,8 @@ Partial Class Trx_TBRawData_OBTBEntry
         '
         'txtTBNet
         '
-        Me.txtTBNet.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtTBNet.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtTBNet.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTBNet.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBNet.DecimalPoint = 0
         Me.txtTBNet.Enabled = False
         Me.txtTBNet.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -348,8 +348,8 @@ Partial Class Trx_TBRawData_OBTBEntry
         '
         'txtTBCredit
         '
-        Me.txtTBCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtTBCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtTBCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTBCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBCredit.DecimalPoint = 0
         Me.txtTBCredit.Enabled = False
         Me.txtTBCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -363,8 +363,8 @@ Partial Class Trx_TBRawData_OBTBEntry
         '
         'txtTBDebit
         '
-        Me.txtTBDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtTBDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtTBDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTBDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBDebit.DecimalPoint = 0
         Me.txtTBDebit.Enabled = False
         Me.txtTBDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -621,7 +621,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         Me.cboVersion.assemblyName = ""
         Me.cboVersion.BackColor = System.Drawing.Color.Transparent
         Me.cboVersion.ConnectionString = Nothing
-        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboVersion.DecimalPoint = 0
         Me.cboVersion.IncludeField = Nothing
         Me.cboVersion.IncludeID = False
@@ -630,7 +630,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         Me.cboVersion.MaxLength = Nothing
         Me.cboVersion.Name = "cboVersion"
         Me.cboVersion.OrderBy = Nothing
-        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboVersion.ReturnValue = Nothing
         Me.cboVersion.RowsPerPage = 0
         Me.cboVersion.SetQuerry = Nothing
@@ -680,7 +680,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         Me.cboEffectivePeriod.assemblyName = "ObreRix"
         Me.cboEffectivePeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboEffectivePeriod.ConnectionString = Nothing
-        Me.cboEffectivePeriod.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboEffectivePeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEffectivePeriod.DecimalPoint = 0
         Me.cboEffectivePeriod.IncludeField = Nothing
         Me.cboEffectivePeriod.IncludeID = False
@@ -689,7 +689,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         Me.cboEffectivePeriod.MaxLength = Nothing
         Me.cboEffectivePeriod.Name = "cboEffectivePeriod"
         Me.cboEffectivePeriod.OrderBy = Nothing
-        Me.cboEffectivePeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboEffectivePeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEffectivePeriod.ReturnValue = Nothing
         Me.cboEffectivePeriod.RowsPerPage = 0
         Me.cboEffectivePeriod.SetQuerry = Nothing
@@ -721,7 +721,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         '
         'txtEffectiveYear
         '
-        Me.txtEffectiveYear.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtEffectiveYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEffectiveYear.Enabled = False
         Me.txtEffectiveYear.Location = New System.Drawing.Point(68, 49)
         Me.txtEffectiveYear.MaxLength = 255
@@ -752,7 +752,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         '
         'numAddCloRate
         '
-        Me.numAddCloRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numAddCloRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numAddCloRate.BackColor = System.Drawing.Color.White
         Me.numAddCloRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddCloRate.DecimalPoint = 13
@@ -768,7 +768,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         '
         'numAddCloDesc
         '
-        Me.numAddCloDesc.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.numAddCloDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddCloDesc.Enabled = False
         Me.numAddCloDesc.Location = New System.Drawing.Point(719, 74)
         Me.numAddCloDesc.Name = "numAddCloDesc"
@@ -779,7 +779,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         '
         'numAddCloCode
         '
-        Me.numAddCloCode.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.numAddCloCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddCloCode.Enabled = False
         Me.numAddCloCode.Location = New System.Drawing.Point(817, 74)
         Me.numAddCloCode.Name = "numAddCloCode"
@@ -800,7 +800,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         '
         'numAddAvrRate
         '
-        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
+        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numAddAvrRate.BackColor = System.Drawing.Color.White
         Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
@@ -816,7 +816,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         '
         'numAddAvrDesc
         '
-        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrDesc.Enabled = False
         Me.numAddAvrDesc.Location = New System.Drawing.Point(786, 49)
         Me.numAddAvrDesc.Name = "numAddAvrDesc"
@@ -827,7 +827,7 @@ Partial Class Trx_TBRawData_OBTBEntry
         '
         'numAddAvrCode
         '
-        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrCode.Enabled = False
         Me.numAddAvrCode.Location = New System.Drawing.Point(719, 48)
         Me.numAddAvrCode.Name = "numAddAvrCode"

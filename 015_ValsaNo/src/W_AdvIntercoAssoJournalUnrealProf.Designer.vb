@@ -140,7 +140,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         '
         'txtUPRemarks
         '
-        Me.txtUPRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtUPRemarks.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtUPRemarks.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtUPRemarks.Location = New System.Drawing.Point(414, 356)
         Me.txtUPRemarks.Multiline = True
@@ -188,7 +188,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboLevel.assemblyName = Nothing
         Me.cboLevel.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel.ConnectionString = Nothing
-        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel.DecimalPoint = 0
         Me.cboLevel.IncludeField = Nothing
         Me.cboLevel.IncludeID = False
@@ -197,7 +197,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NormalQuerry
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing
@@ -319,7 +319,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboEntitySec.assemblyName = Nothing
         Me.cboEntitySec.BackColor = System.Drawing.Color.Transparent
         Me.cboEntitySec.ConnectionString = Nothing
-        Me.cboEntitySec.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntitySec.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntitySec.DecimalPoint = 0
         Me.cboEntitySec.IncludeField = Nothing
         Me.cboEntitySec.IncludeID = False
@@ -328,7 +328,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboEntitySec.MaxLength = Nothing
         Me.cboEntitySec.Name = "cboEntitySec"
         Me.cboEntitySec.OrderBy = Nothing
-        Me.cboEntitySec.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NormalQuerry
+        Me.cboEntitySec.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntitySec.ReturnValue = Nothing
         Me.cboEntitySec.RowsPerPage = 0
         Me.cboEntitySec.SetQuerry = Nothing
@@ -341,7 +341,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         '
         'txtAggregate
         '
-        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate.Location = New System.Drawing.Point(441, 324)
         Me.txtAggregate.Name = "txtAggregate"
         Me.txtAggregate.Size = New System.Drawing.Size(100, 21)
@@ -357,7 +357,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboAggregate.assemblyName = Nothing
         Me.cboAggregate.BackColor = System.Drawing.Color.Transparent
         Me.cboAggregate.ConnectionString = Nothing
-        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboAggregate.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAggregate.DecimalPoint = 0
         Me.cboAggregate.IncludeField = Nothing
         Me.cboAggregate.IncludeID = False
@@ -366,7 +366,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboAggregate.MaxLength = Nothing
         Me.cboAggregate.Name = "cboAggregate"
         Me.cboAggregate.OrderBy = Nothing
-        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NormalQuerry
+        Me.cboAggregate.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAggregate.ReturnValue = Nothing
         Me.cboAggregate.RowsPerPage = 0
         Me.cboAggregate.SetQuerry = Nothing
@@ -398,7 +398,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -407,7 +407,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NormalQuerry
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -456,7 +456,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboEntityB.assemblyName = Nothing
         Me.cboEntityB.BackColor = System.Drawing.Color.Transparent
         Me.cboEntityB.ConnectionString = Nothing
-        Me.cboEntityB.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntityB.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntityB.DecimalPoint = 0
         Me.cboEntityB.IncludeField = Nothing
         Me.cboEntityB.IncludeID = False
@@ -465,7 +465,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboEntityB.MaxLength = Nothing
         Me.cboEntityB.Name = "cboEntityB"
         Me.cboEntityB.OrderBy = Nothing
-        Me.cboEntityB.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NormalQuerry
+        Me.cboEntityB.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntityB.ReturnValue = Nothing
         Me.cboEntityB.RowsPerPage = 0
         Me.cboEntityB.SetQuerry = Nothing
@@ -482,7 +482,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboEntityA.assemblyName = Nothing
         Me.cboEntityA.BackColor = System.Drawing.Color.Transparent
         Me.cboEntityA.ConnectionString = Nothing
-        Me.cboEntityA.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntityA.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntityA.DecimalPoint = 0
         Me.cboEntityA.IncludeField = Nothing
         Me.cboEntityA.IncludeID = False
@@ -491,7 +491,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboEntityA.MaxLength = Nothing
         Me.cboEntityA.Name = "cboEntityA"
         Me.cboEntityA.OrderBy = Nothing
-        Me.cboEntityA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NormalQuerry
+        Me.cboEntityA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntityA.ReturnValue = Nothing
         Me.cboEntityA.RowsPerPage = 0
         Me.cboEntityA.SetQuerry = Nothing
@@ -542,7 +542,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -551,7 +551,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NormalQuerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -578,7 +578,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -587,7 +587,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ListID
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -615,7 +615,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboType.assemblyName = "ValsaNo"
         Me.cboType.BackColor = System.Drawing.Color.Transparent
         Me.cboType.ConnectionString = Nothing
-        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboType.DecimalPoint = 0
         Me.cboType.IncludeField = Nothing
         Me.cboType.IncludeID = False
@@ -624,7 +624,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         Me.cboType.MaxLength = Nothing
         Me.cboType.Name = "cboType"
         Me.cboType.OrderBy = Nothing
-        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NormalQuerry
+        Me.cboType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboType.ReturnValue = Nothing
         Me.cboType.RowsPerPage = 0
         Me.cboType.SetQuerry = Nothing
@@ -832,7 +832,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(836, 384)
@@ -843,7 +843,7 @@ Partial Class W_AdvIntercoAssoJournalUnrealProf
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(694, 384)

@@ -212,7 +212,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         '
         'txtAggregate
         '
-        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate.Location = New System.Drawing.Point(656, 18)
         Me.txtAggregate.Name = "txtAggregate"
         Me.txtAggregate.Size = New System.Drawing.Size(280, 20)
@@ -248,7 +248,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -257,7 +257,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Public]
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -306,7 +306,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -315,7 +315,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Public_ID
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -399,7 +399,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         'txtMIBalance
         '
         Me.txtMIBalance.BackColor = System.Drawing.Color.White
-        Me.txtMIBalance.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtMIBalance.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtMIBalance.Enabled = False
         Me.txtMIBalance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtMIBalance.Location = New System.Drawing.Point(779, 158)
@@ -410,7 +410,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(735, 128)
@@ -420,7 +420,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(618, 128)
@@ -448,7 +448,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -457,7 +457,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Public]
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -474,7 +474,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         Me.cboPercentageShareholding.assemblyName = Nothing
         Me.cboPercentageShareholding.BackColor = System.Drawing.Color.Transparent
         Me.cboPercentageShareholding.ConnectionString = Nothing
-        Me.cboPercentageShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboPercentageShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPercentageShareholding.DecimalPoint = 0
         Me.cboPercentageShareholding.IncludeField = Nothing
         Me.cboPercentageShareholding.IncludeID = False
@@ -483,7 +483,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         Me.cboPercentageShareholding.MaxLength = Nothing
         Me.cboPercentageShareholding.Name = "cboPercentageShareholding"
         Me.cboPercentageShareholding.OrderBy = Nothing
-        Me.cboPercentageShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Public]
+        Me.cboPercentageShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboPercentageShareholding.ReturnValue = Nothing
         Me.cboPercentageShareholding.RowsPerPage = 0
         Me.cboPercentageShareholding.SetQuerry = Nothing
@@ -500,7 +500,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         Me.cboMI_BS.assemblyName = Nothing
         Me.cboMI_BS.BackColor = System.Drawing.Color.Transparent
         Me.cboMI_BS.ConnectionString = Nothing
-        Me.cboMI_BS.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboMI_BS.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMI_BS.DecimalPoint = 0
         Me.cboMI_BS.IncludeField = Nothing
         Me.cboMI_BS.IncludeID = False
@@ -509,7 +509,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         Me.cboMI_BS.MaxLength = Nothing
         Me.cboMI_BS.Name = "cboMI_BS"
         Me.cboMI_BS.OrderBy = Nothing
-        Me.cboMI_BS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Public]
+        Me.cboMI_BS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboMI_BS.ReturnValue = Nothing
         Me.cboMI_BS.RowsPerPage = 0
         Me.cboMI_BS.SetQuerry = Nothing
@@ -526,7 +526,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -535,7 +535,7 @@ Partial Class W_BatchMIForeignExchangeReserve
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Public]
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing

@@ -204,7 +204,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         'txtMIBalance
         '
         Me.txtMIBalance.BackColor = System.Drawing.Color.White
-        Me.txtMIBalance.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtMIBalance.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtMIBalance.Enabled = False
         Me.txtMIBalance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtMIBalance.Location = New System.Drawing.Point(657, 176)
@@ -215,7 +215,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(321, 201)
@@ -225,7 +225,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(322, 176)
@@ -259,7 +259,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboMI_BS.assemblyName = Nothing
         Me.cboMI_BS.BackColor = System.Drawing.Color.Transparent
         Me.cboMI_BS.ConnectionString = Nothing
-        Me.cboMI_BS.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboMI_BS.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMI_BS.DecimalPoint = 0
         Me.cboMI_BS.IncludeField = Nothing
         Me.cboMI_BS.IncludeID = False
@@ -268,7 +268,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboMI_BS.MaxLength = Nothing
         Me.cboMI_BS.Name = "cboMI_BS"
         Me.cboMI_BS.OrderBy = Nothing
-        Me.cboMI_BS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboMI_BS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMI_BS.ReturnValue = Nothing
         Me.cboMI_BS.RowsPerPage = 0
         Me.cboMI_BS.SetQuerry = Nothing
@@ -294,7 +294,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboMI_PL.assemblyName = Nothing
         Me.cboMI_PL.BackColor = System.Drawing.Color.Transparent
         Me.cboMI_PL.ConnectionString = Nothing
-        Me.cboMI_PL.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboMI_PL.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMI_PL.DecimalPoint = 0
         Me.cboMI_PL.IncludeField = Nothing
         Me.cboMI_PL.IncludeID = False
@@ -303,7 +303,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboMI_PL.MaxLength = Nothing
         Me.cboMI_PL.Name = "cboMI_PL"
         Me.cboMI_PL.OrderBy = Nothing
-        Me.cboMI_PL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboMI_PL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMI_PL.ReturnValue = Nothing
         Me.cboMI_PL.RowsPerPage = 0
         Me.cboMI_PL.SetQuerry = Nothing
@@ -338,7 +338,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboPercentageShareholding.assemblyName = "ObreRix"
         Me.cboPercentageShareholding.BackColor = System.Drawing.Color.Transparent
         Me.cboPercentageShareholding.ConnectionString = Nothing
-        Me.cboPercentageShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboPercentageShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPercentageShareholding.DecimalPoint = 0
         Me.cboPercentageShareholding.IncludeField = Nothing
         Me.cboPercentageShareholding.IncludeID = False
@@ -347,7 +347,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboPercentageShareholding.MaxLength = Nothing
         Me.cboPercentageShareholding.Name = "cboPercentageShareholding"
         Me.cboPercentageShareholding.OrderBy = Nothing
-        Me.cboPercentageShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboPercentageShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPercentageShareholding.ReturnValue = Nothing
         Me.cboPercentageShareholding.RowsPerPage = 0
         Me.cboPercentageShareholding.SetQuerry = Nothing
@@ -376,7 +376,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -385,7 +385,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -412,7 +412,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -421,7 +421,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -482,7 +482,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         '
         'txtAggregate
         '
-        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate.Location = New System.Drawing.Point(632, 16)
         Me.txtAggregate.Name = "txtAggregate"
         Me.txtAggregate.Size = New System.Drawing.Size(280, 20)
@@ -518,7 +518,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -527,7 +527,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -576,7 +576,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.TextNumber
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -585,7 +585,7 @@ Partial Class W_BatchMinorityInterestShareofProfit
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Full
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing

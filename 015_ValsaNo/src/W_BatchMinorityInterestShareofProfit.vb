@@ -188,7 +188,7 @@ Public Class W_BatchMinorityInterestShareofProfit
 
                                 ' The percentage lookup depends on the entity, so it must be
                                 ' reloaded after 874 and before 878 selects this row's percentage.
-                                Call pclsWComputationMinorityInterest.gf_IntializeForm(Me.cboPercentageShareholding, Me.cboEntity.get_Text("Fin_Entity_Main_Code"), False)
+                                Call pclsWComputationMinorityInterest.gf_IntializeForm(Me.cboPercentageShareholding, Me.cboEntity.Text("Fin_Entity_Main_Code"), False)
                                 Me.cboPercentageShareholding.Text = Me.cboPercentageShareholding.ReturnID(.Rows(i).Cells("Percentage").Value, "PercentageShare")
                                 Me.chkIsGroup.Checked = CBool(.Rows(i).Cells("IsGroup").Value)
                                 Dim strRemark As String = IsDBStrNull(.Rows(i).Cells("Remark").Value)
@@ -196,7 +196,7 @@ Public Class W_BatchMinorityInterestShareofProfit
                                 Dim DateTxn As New FMergeControl.FMerge_DatePicker
 
                                 ' The journal date is the end date of the chosen period.
-                                DateTxn.Value = pclsPeriod.gf_RetrieveRecord(CInt(Me.cboPeriod.get_Text("Fin_Period_Code")), "EndDate")
+                                DateTxn.Value = pclsPeriod.gf_RetrieveRecord(CInt(Me.cboPeriod.Text("Fin_Period_Code")), "EndDate")
 
                                 Dim strRemark1 As String = ""
                                 Dim strDocNo As String = ""
@@ -242,7 +242,7 @@ Public Class W_BatchMinorityInterestShareofProfit
 
                                     Dim intMaxGroupNo As Integer = 0
 
-                                    Call pclsWPiecemealAcquisitionGoodwill.gf_SaveGoodwill(Me.dgResult, "Result", Me.cboPeriod, Me.cboEntity, "W_MinorityInterestShareofProfit", Nothing, Me.numPercentage, 0, intMaxGroupNo, DateTxn, Me.intMICOACode, Me.numMIAmt, Me.numMIRate, Me.numMIForexAmt, 0, 0, 0, 0, 0, 0, CInt(cboGroup.get_Text("Fin_Entity_Main_Code")), Me.txtAggregate.Text, chkIsGroup.Checked, "", 0)
+                                    Call pclsWPiecemealAcquisitionGoodwill.gf_SaveGoodwill(Me.dgResult, "Result", Me.cboPeriod, Me.cboEntity, "W_MinorityInterestShareofProfit", Nothing, Me.numPercentage, 0, intMaxGroupNo, DateTxn, Me.intMICOACode, Me.numMIAmt, Me.numMIRate, Me.numMIForexAmt, 0, 0, 0, 0, 0, 0, CInt(cboGroup.Text("Fin_Entity_Main_Code")), Me.txtAggregate.Text, chkIsGroup.Checked, "", 0)
 
 
                                     ' The audit entry and journal posting happen only when the
@@ -250,7 +250,7 @@ Public Class W_BatchMinorityInterestShareofProfit
                                     If Me.dgResult.RowCount > 0 Then
                                         Dim strFiscalYear, strFiscalPeriod As String
                                         strFiscalYear = "" : strFiscalPeriod = ""
-                                        Call clsExtended.gs_RetrieveFinancialYearNPeriod(cboPeriod.get_Text("Fin_Period_Code"), strFiscalYear, strFiscalPeriod)
+                                        Call clsExtended.gs_RetrieveFinancialYearNPeriod(cboPeriod.Text("Fin_Period_Code"), strFiscalYear, strFiscalPeriod)
 
 
                                         If clsExtended.gf_AuditTrialInsert(Me.Name, "", "", "", Me.txtAggregate.Text, "", "", cboGroup.Text, cboEntity.Text, "", "", strFiscalYear, strFiscalPeriod, "", "Process Data", False, "") = False Then

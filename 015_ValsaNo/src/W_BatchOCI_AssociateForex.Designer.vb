@@ -222,7 +222,7 @@ Partial Class W_BatchOCI_AssociateForex
         '
         'txtAggregate
         '
-        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate.Location = New System.Drawing.Point(656, 18)
         Me.txtAggregate.MaxLength = 100
         Me.txtAggregate.Name = "txtAggregate"
@@ -248,7 +248,7 @@ Partial Class W_BatchOCI_AssociateForex
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = CType(0, Short)
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -306,7 +306,7 @@ Partial Class W_BatchOCI_AssociateForex
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = CType(0, Short)
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -315,7 +315,7 @@ Partial Class W_BatchOCI_AssociateForex
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Period
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = CType(0, Short)
         Me.cboPeriod.SetQuerry = Nothing
@@ -380,7 +380,7 @@ Partial Class W_BatchOCI_AssociateForex
         'txtMIBalance
         '
         Me.txtMIBalance.BackColor = System.Drawing.Color.White
-        Me.txtMIBalance.DataType = DrateTix.FMerge_TextBox.intDataType.StringType
+        Me.txtMIBalance.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtMIBalance.Enabled = False
         Me.txtMIBalance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtMIBalance.Location = New System.Drawing.Point(779, 158)
@@ -409,7 +409,7 @@ Partial Class W_BatchOCI_AssociateForex
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = CType(0, Short)
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -435,7 +435,7 @@ Partial Class W_BatchOCI_AssociateForex
         Me.cboPercentageShareholding.assemblyName = Nothing
         Me.cboPercentageShareholding.BackColor = System.Drawing.Color.Transparent
         Me.cboPercentageShareholding.ConnectionString = Nothing
-        Me.cboPercentageShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboPercentageShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPercentageShareholding.DecimalPoint = CType(0, Short)
         Me.cboPercentageShareholding.IncludeField = Nothing
         Me.cboPercentageShareholding.IncludeID = False
@@ -461,7 +461,7 @@ Partial Class W_BatchOCI_AssociateForex
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.CharType
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = CType(0, Short)
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False

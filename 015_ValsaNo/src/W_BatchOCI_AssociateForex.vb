@@ -478,7 +478,7 @@ Public Class W_BatchOCI_AssociateForex
                                     rclsOthersComprehensiveIcome = New Trx_OthersComprehensiveIcome
                                     Me.BringToFront()
                                     PstrPeriodCode = "" : pstTransactionDateCode = ""
-                                    FMergeBusiness.clsExtended.gs_RetrieveFinancialYearNPeriod(Me.cboPeriod.get_Text("Fin_Period_Code"), PstrPeriodCode, pstTransactionDateCode)
+                                    FMergeBusiness.clsExtended.gs_RetrieveFinancialYearNPeriod(Me.cboPeriod.Text("Fin_Period_Code"), PstrPeriodCode, pstTransactionDateCode)
 
                                     ' If the audit insert fails, the whole run ends, not just this
                                     ' row. Later rows stay unprocessed with blank status.

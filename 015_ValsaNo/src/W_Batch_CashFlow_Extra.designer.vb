@@ -166,7 +166,7 @@ Partial Class W_Batch_CashFlow_Extra
         Me.cboImportOption.assemblyName = ""
         Me.cboImportOption.BackColor = System.Drawing.Color.Transparent
         Me.cboImportOption.ConnectionString = Nothing
-        Me.cboImportOption.DataType = DrateTix.FMerge_LookUp.intDataType.TextBox
+        Me.cboImportOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboImportOption.DecimalPoint = 0
         Me.cboImportOption.IncludeField = Nothing
         Me.cboImportOption.IncludeID = False
@@ -202,7 +202,7 @@ Partial Class W_Batch_CashFlow_Extra
         Me.cboExportOption.assemblyName = Nothing
         Me.cboExportOption.BackColor = System.Drawing.Color.Transparent
         Me.cboExportOption.ConnectionString = Nothing
-        Me.cboExportOption.DataType = DrateTix.FMerge_LookUp.intDataType.TextBox
+        Me.cboExportOption.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboExportOption.DecimalPoint = 0
         Me.cboExportOption.IncludeField = Nothing
         Me.cboExportOption.IncludeID = False
@@ -252,7 +252,7 @@ Partial Class W_Batch_CashFlow_Extra
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.TextBox
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Location = New System.Drawing.Point(142, 61)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True
@@ -320,7 +320,7 @@ Partial Class W_Batch_CashFlow_Extra
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.TextBox
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -367,7 +367,7 @@ Partial Class W_Batch_CashFlow_Extra
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.TextBox
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -376,7 +376,7 @@ Partial Class W_Batch_CashFlow_Extra
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Querry
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = CType(0, Short)
         Me.cboPeriod.SetQuerry = Nothing
@@ -421,7 +421,7 @@ Partial Class W_Batch_CashFlow_Extra
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.TextBox
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -451,8 +451,8 @@ Partial Class W_Batch_CashFlow_Extra
         '
         'numAddAvrRate
         '
-        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = CType(13, Short)
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddAvrRate.Location = New System.Drawing.Point(684, 220)
@@ -466,7 +466,7 @@ Partial Class W_Batch_CashFlow_Extra
         '
         'numAddAvrDesc
         '
-        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.TextBox
+        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrDesc.Enabled = False
         Me.numAddAvrDesc.Location = New System.Drawing.Point(533, 220)
         Me.numAddAvrDesc.Name = "numAddAvrDesc"
@@ -477,7 +477,7 @@ Partial Class W_Batch_CashFlow_Extra
         '
         'numAddAvrCode
         '
-        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.TextBox
+        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrCode.Enabled = False
         Me.numAddAvrCode.Location = New System.Drawing.Point(466, 220)
         Me.numAddAvrCode.Name = "numAddAvrCode"
@@ -498,8 +498,8 @@ Partial Class W_Batch_CashFlow_Extra
         '
         'numAddCloRate
         '
-        Me.numAddCloRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numAddCloRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numAddCloRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numAddCloRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddCloRate.DecimalPoint = CType(13, Short)
         Me.numAddCloRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddCloRate.Location = New System.Drawing.Point(684, 246)
@@ -513,7 +513,7 @@ Partial Class W_Batch_CashFlow_Extra
         '
         'numAddCloDesc
         '
-        Me.numAddCloDesc.DataType = DrateTix.FMerge_TextBox.intDataType.TextBox
+        Me.numAddCloDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddCloDesc.Enabled = False
         Me.numAddCloDesc.Location = New System.Drawing.Point(533, 246)
         Me.numAddCloDesc.Name = "numAddCloDesc"
@@ -524,7 +524,7 @@ Partial Class W_Batch_CashFlow_Extra
         '
         'numAddCloCode
         '
-        Me.numAddCloCode.DataType = DrateTix.FMerge_TextBox.intDataType.TextBox
+        Me.numAddCloCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddCloCode.Enabled = False
         Me.numAddCloCode.Location = New System.Drawing.Point(466, 246)
         Me.numAddCloCode.Name = "numAddCloCode"

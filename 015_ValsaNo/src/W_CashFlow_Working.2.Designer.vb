@@ -253,7 +253,7 @@ Partial Class W_CashFlow_Working
         Me.Panel24.Size = New System.Drawing.Size(780, 428)
         Me.Panel24.TabIndex = 12
         Me.txtCFTrd2ForexEquityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtCFTrd2ForexEquityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtCFTrd2ForexEquityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFTrd2ForexEquityTotal.DecimalPoint = 0
         Me.txtCFTrd2ForexEquityTotal.Enabled = False
         Me.txtCFTrd2ForexEquityTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -266,7 +266,7 @@ Partial Class W_CashFlow_Working
         Me.txtCFTrd2ForexEquityTotal.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.txtCFTrd2ForexEquityTotal.Visible = False
         Me.txtCFTrf2ForexTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtCFTrf2ForexTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtCFTrf2ForexTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFTrf2ForexTotal.DecimalPoint = 0
         Me.txtCFTrf2ForexTotal.Enabled = False
         Me.txtCFTrf2ForexTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -323,7 +323,7 @@ Partial Class W_CashFlow_Working
         Me.picBoxCFTrf2.TabIndex = 20
         Me.picBoxCFTrf2.TabStop = False
         Me.txtCFTrf2EquityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtCFTrf2EquityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtCFTrf2EquityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFTrf2EquityTotal.DecimalPoint = 0
         Me.txtCFTrf2EquityTotal.Enabled = False
         Me.txtCFTrf2EquityTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -335,7 +335,7 @@ Partial Class W_CashFlow_Working
         Me.txtCFTrf2EquityTotal.Text = "0"
         Me.txtCFTrf2EquityTotal.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.txtCFTrf2Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtCFTrf2Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtCFTrf2Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFTrf2Total.DecimalPoint = 0
         Me.txtCFTrf2Total.Enabled = False
         Me.txtCFTrf2Total.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -624,7 +624,7 @@ Partial Class W_CashFlow_Working
         Me.picBoxCFTrf1.TabIndex = 19
         Me.picBoxCFTrf1.TabStop = False
         Me.txtCFTrf1Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtCFTrf1Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtCFTrf1Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFTrf1Total.DecimalPoint = 0
         Me.txtCFTrf1Total.Enabled = False
         Me.txtCFTrf1Total.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

@@ -302,8 +302,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFMv2ForexEquityTotal
         '
-        Me.txtCFMv2ForexEquityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative_AllHaveBrackets
-        Me.txtCFMv2ForexEquityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtCFMv2ForexEquityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFMv2ForexEquityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFMv2ForexEquityTotal.DecimalPoint = 0
         Me.txtCFMv2ForexEquityTotal.Enabled = False
         Me.txtCFMv2ForexEquityTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -318,8 +318,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFMv2EquityTotal
         '
-        Me.txtCFMv2EquityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative_AllHaveBrackets
-        Me.txtCFMv2EquityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtCFMv2EquityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFMv2EquityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFMv2EquityTotal.DecimalPoint = 0
         Me.txtCFMv2EquityTotal.Enabled = False
         Me.txtCFMv2EquityTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -373,8 +373,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFMv2ForexTotal
         '
-        Me.txtCFMv2ForexTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative_AllHaveBrackets
-        Me.txtCFMv2ForexTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtCFMv2ForexTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFMv2ForexTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFMv2ForexTotal.DecimalPoint = 0
         Me.txtCFMv2ForexTotal.Enabled = False
         Me.txtCFMv2ForexTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -389,8 +389,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFMv2Total
         '
-        Me.txtCFMv2Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative_AllHaveBrackets
-        Me.txtCFMv2Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtCFMv2Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFMv2Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFMv2Total.DecimalPoint = 0
         Me.txtCFMv2Total.Enabled = False
         Me.txtCFMv2Total.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -764,8 +764,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFMv1Total
         '
-        Me.txtCFMv1Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative_AllHaveBrackets
-        Me.txtCFMv1Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtCFMv1Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFMv1Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFMv1Total.DecimalPoint = 0
         Me.txtCFMv1Total.Enabled = False
         Me.txtCFMv1Total.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

@@ -764,7 +764,7 @@ Partial Class W_CashFlow_Working
         Me.cboSubCategory.assemblyName = "ObreRix"
         Me.cboSubCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboSubCategory.ConnectionString = Nothing
-        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.StringData
+        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSubCategory.DecimalPoint = 0
         Me.cboSubCategory.IncludeField = Nothing
         Me.cboSubCategory.IncludeID = False
@@ -773,7 +773,7 @@ Partial Class W_CashFlow_Working
         Me.cboSubCategory.MaxLength = Nothing
         Me.cboSubCategory.Name = "cboSubCategory"
         Me.cboSubCategory.OrderBy = Nothing
-        Me.cboSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SingleGrid
+        Me.cboSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSubCategory.ReturnValue = Nothing
         Me.cboSubCategory.RowsPerPage = CType(0, Short)
         Me.cboSubCategory.SetQuerry = Nothing
@@ -799,7 +799,7 @@ Partial Class W_CashFlow_Working
         Me.cboMainCategory.assemblyName = "ObreRix"
         Me.cboMainCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboMainCategory.ConnectionString = Nothing
-        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.StringData
+        Me.cboMainCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMainCategory.DecimalPoint = 0
         Me.cboMainCategory.IncludeField = Nothing
         Me.cboMainCategory.IncludeID = False
@@ -808,7 +808,7 @@ Partial Class W_CashFlow_Working
         Me.cboMainCategory.MaxLength = Nothing
         Me.cboMainCategory.Name = "cboMainCategory"
         Me.cboMainCategory.OrderBy = Nothing
-        Me.cboMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SingleGrid
+        Me.cboMainCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMainCategory.ReturnValue = Nothing
         Me.cboMainCategory.RowsPerPage = CType(0, Short)
         Me.cboMainCategory.SetQuerry = Nothing
@@ -834,7 +834,7 @@ Partial Class W_CashFlow_Working
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.StringData
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -843,7 +843,7 @@ Partial Class W_CashFlow_Working
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SingleGrid
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = CType(0, Short)
         Me.cboEntity.SetQuerry = Nothing
@@ -920,7 +920,7 @@ Partial Class W_CashFlow_Working
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.StringData
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -929,7 +929,7 @@ Partial Class W_CashFlow_Working
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SingleComboBox
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = CType(0, Short)
         Me.cboPeriod.SetQuerry = Nothing
@@ -946,7 +946,7 @@ Partial Class W_CashFlow_Working
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.StringData
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -955,7 +955,7 @@ Partial Class W_CashFlow_Working
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SingleGrid
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = CType(0, Short)
         Me.cboGroup.SetQuerry = Nothing

@@ -585,8 +585,8 @@ Partial Class W_CashFlow_Working
         '
         'txtAmount
         '
-        Me.txtAmount.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.txtAmount.DataType = DrateTix.FMerge_NumberBox.intDataType.Currency
+        Me.txtAmount.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtAmount.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAmount.DecimalPoint = 0
         Me.txtAmount.Enabled = False
         Me.txtAmount.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -615,7 +615,7 @@ Partial Class W_CashFlow_Working
         Me.cboCashFlowHeader.assemblyName = Nothing
         Me.cboCashFlowHeader.BackColor = System.Drawing.Color.Transparent
         Me.cboCashFlowHeader.ConnectionString = Nothing
-        Me.cboCashFlowHeader.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboCashFlowHeader.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCashFlowHeader.DecimalPoint = 0
         Me.cboCashFlowHeader.IncludeField = Nothing
         Me.cboCashFlowHeader.IncludeID = False
@@ -624,7 +624,7 @@ Partial Class W_CashFlow_Working
         Me.cboCashFlowHeader.MaxLength = Nothing
         Me.cboCashFlowHeader.Name = "cboCashFlowHeader"
         Me.cboCashFlowHeader.OrderBy = Nothing
-        Me.cboCashFlowHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboCashFlowHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCashFlowHeader.ReturnValue = Nothing
         Me.cboCashFlowHeader.RowsPerPage = 0
         Me.cboCashFlowHeader.SetQuerry = Nothing
@@ -652,7 +652,7 @@ Partial Class W_CashFlow_Working
         Me.cboTransactionDesc.assemblyName = "ObreRix"
         Me.cboTransactionDesc.BackColor = System.Drawing.Color.Transparent
         Me.cboTransactionDesc.ConnectionString = Nothing
-        Me.cboTransactionDesc.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboTransactionDesc.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTransactionDesc.DecimalPoint = 0
         Me.cboTransactionDesc.IncludeField = Nothing
         Me.cboTransactionDesc.IncludeID = False
@@ -661,7 +661,7 @@ Partial Class W_CashFlow_Working
         Me.cboTransactionDesc.MaxLength = Nothing
         Me.cboTransactionDesc.Name = "cboTransactionDesc"
         Me.cboTransactionDesc.OrderBy = Nothing
-        Me.cboTransactionDesc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboTransactionDesc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTransactionDesc.ReturnValue = Nothing
         Me.cboTransactionDesc.RowsPerPage = 0
         Me.cboTransactionDesc.SetQuerry = Nothing

@@ -115,9 +115,9 @@ Partial Class W_CashFlow_Working
         '
         'txtAdjustedEquityForex
         '
-        Me.txtAdjustedEquityForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtAdjustedEquityForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtAdjustedEquityForex.BackColor = System.Drawing.Color.White
-        Me.txtAdjustedEquityForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtAdjustedEquityForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAdjustedEquityForex.DecimalPoint = 0
         Me.txtAdjustedEquityForex.Enabled = False
         Me.txtAdjustedEquityForex.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -163,9 +163,9 @@ Partial Class W_CashFlow_Working
         '
         'txtCashFlowSubGroupForex
         '
-        Me.txtCashFlowSubGroupForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtCashFlowSubGroupForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtCashFlowSubGroupForex.BackColor = System.Drawing.Color.White
-        Me.txtCashFlowSubGroupForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtCashFlowSubGroupForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCashFlowSubGroupForex.DecimalPoint = 0
         Me.txtCashFlowSubGroupForex.Enabled = False
         Me.txtCashFlowSubGroupForex.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -296,9 +296,9 @@ Partial Class W_CashFlow_Working
         '
         'txtAdjustedForexManual
         '
-        Me.txtAdjustedForexManual.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtAdjustedForexManual.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtAdjustedForexManual.BackColor = System.Drawing.Color.White
-        Me.txtAdjustedForexManual.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtAdjustedForexManual.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAdjustedForexManual.DecimalPoint = 0
         Me.txtAdjustedForexManual.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAdjustedForexManual.Location = New System.Drawing.Point(504, 264)
@@ -349,9 +349,9 @@ Partial Class W_CashFlow_Working
         '
         'txtNonCashWeightedAverage
         '
-        Me.txtNonCashWeightedAverage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtNonCashWeightedAverage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtNonCashWeightedAverage.BackColor = System.Drawing.Color.White
-        Me.txtNonCashWeightedAverage.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtNonCashWeightedAverage.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtNonCashWeightedAverage.DecimalPoint = 0
         Me.txtNonCashWeightedAverage.Enabled = False
         Me.txtNonCashWeightedAverage.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -376,9 +376,9 @@ Partial Class W_CashFlow_Working
         '
         'txtAdjustedForex
         '
-        Me.txtAdjustedForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtAdjustedForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtAdjustedForex.BackColor = System.Drawing.Color.White
-        Me.txtAdjustedForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtAdjustedForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAdjustedForex.DecimalPoint = 0
         Me.txtAdjustedForex.Enabled = False
         Me.txtAdjustedForex.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -403,9 +403,9 @@ Partial Class W_CashFlow_Working
         '
         'txtCashFlowForex
         '
-        Me.txtCashFlowForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtCashFlowForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtCashFlowForex.BackColor = System.Drawing.Color.White
-        Me.txtCashFlowForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtCashFlowForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCashFlowForex.DecimalPoint = 0
         Me.txtCashFlowForex.Enabled = False
         Me.txtCashFlowForex.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -420,9 +420,9 @@ Partial Class W_CashFlow_Working
         '
         'txtForexTotal
         '
-        Me.txtForexTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtForexTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtForexTotal.BackColor = System.Drawing.Color.White
-        Me.txtForexTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtForexTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtForexTotal.DecimalPoint = 0
         Me.txtForexTotal.Enabled = False
         Me.txtForexTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -456,9 +456,9 @@ Partial Class W_CashFlow_Working
         '
         'txtTBForex
         '
-        Me.txtTBForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtTBForex.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtTBForex.BackColor = System.Drawing.Color.White
-        Me.txtTBForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtTBForex.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBForex.DecimalPoint = 0
         Me.txtTBForex.Enabled = False
         Me.txtTBForex.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -519,8 +519,8 @@ Partial Class W_CashFlow_Working
         '
         'txtEndPreAcq
         '
-        Me.txtEndPreAcq.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtEndPreAcq.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtEndPreAcq.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtEndPreAcq.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtEndPreAcq.DecimalPoint = 0
         Me.txtEndPreAcq.Enabled = False
         Me.txtEndPreAcq.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -562,8 +562,8 @@ Partial Class W_CashFlow_Working
         '
         'txtTotalEnd
         '
-        Me.txtTotalEnd.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtTotalEnd.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtTotalEnd.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTotalEnd.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalEnd.DecimalPoint = 0
         Me.txtTotalEnd.Enabled = False
         Me.txtTotalEnd.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -577,8 +577,8 @@ Partial Class W_CashFlow_Working
         '
         'txtDisposal
         '
-        Me.txtDisposal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtDisposal.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtDisposal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtDisposal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDisposal.DecimalPoint = 0
         Me.txtDisposal.Enabled = False
         Me.txtDisposal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -602,8 +602,8 @@ Partial Class W_CashFlow_Working
         '
         'txtJournalEntriesEnd
         '
-        Me.txtJournalEntriesEnd.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtJournalEntriesEnd.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtJournalEntriesEnd.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtJournalEntriesEnd.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtJournalEntriesEnd.DecimalPoint = 0
         Me.txtJournalEntriesEnd.Enabled = False
         Me.txtJournalEntriesEnd.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -617,8 +617,8 @@ Partial Class W_CashFlow_Working
         '
         'txtVariance
         '
-        Me.txtVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtVariance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtVariance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtVariance.DecimalPoint = 0
         Me.txtVariance.Enabled = False
         Me.txtVariance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -642,8 +642,8 @@ Partial Class W_CashFlow_Working
         '
         'txtTBEndPeriod
         '
-        Me.txtTBEndPeriod.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtTBEndPeriod.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtTBEndPeriod.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTBEndPeriod.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBEndPeriod.DecimalPoint = 0
         Me.txtTBEndPeriod.Enabled = False
         Me.txtTBEndPeriod.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -667,9 +667,9 @@ Partial Class W_CashFlow_Working
         '
         'txtReconciliationAmt
         '
-        Me.txtReconciliationAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.txtReconciliationAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtReconciliationAmt.BackColor = System.Drawing.Color.White
-        Me.txtReconciliationAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtReconciliationAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtReconciliationAmt.DecimalPoint = 0
         Me.txtReconciliationAmt.Enabled = False
         Me.txtReconciliationAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -721,8 +721,8 @@ Partial Class W_CashFlow_Working
         '
         'txtDisposalBegin
         '
-        Me.txtDisposalBegin.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtDisposalBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtDisposalBegin.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtDisposalBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDisposalBegin.DecimalPoint = 0
         Me.txtDisposalBegin.Enabled = False
         Me.txtDisposalBegin.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -764,8 +764,8 @@ Partial Class W_CashFlow_Working
         '
         'txtPreAcqBegin
         '
-        Me.txtPreAcqBegin.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtPreAcqBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtPreAcqBegin.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtPreAcqBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPreAcqBegin.DecimalPoint = 0
         Me.txtPreAcqBegin.Enabled = False
         Me.txtPreAcqBegin.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -779,8 +779,8 @@ Partial Class W_CashFlow_Working
         '
         'txtTotalBegin
         '
-        Me.txtTotalBegin.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtTotalBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtTotalBegin.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTotalBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalBegin.DecimalPoint = 0
         Me.txtTotalBegin.Enabled = False
         Me.txtTotalBegin.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -794,8 +794,8 @@ Partial Class W_CashFlow_Working
         '
         'txtJournalEntries
         '
-        Me.txtJournalEntries.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtJournalEntries.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtJournalEntries.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtJournalEntries.DecimalPoint = 0
         Me.txtJournalEntries.Enabled = False
         Me.txtJournalEntries.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -819,8 +819,8 @@ Partial Class W_CashFlow_Working
         '
         'txtTBBegin
         '
-        Me.txtTBBegin.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtTBBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtTBBegin.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtTBBegin.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTBBegin.DecimalPoint = 0
         Me.txtTBBegin.Enabled = False
         Me.txtTBBegin.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

@@ -39,8 +39,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFNCIPLBottomTotal
         '
-        Me.txtCFNCIPLBottomTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtCFNCIPLBottomTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Integers
+        Me.txtCFNCIPLBottomTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFNCIPLBottomTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtCFNCIPLBottomTotal.DecimalPoint = 0
         Me.txtCFNCIPLBottomTotal.Enabled = False
         Me.txtCFNCIPLBottomTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -64,8 +64,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFNCIPLTopTotal
         '
-        Me.txtCFNCIPLTopTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtCFNCIPLTopTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Integers
+        Me.txtCFNCIPLTopTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFNCIPLTopTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtCFNCIPLTopTotal.DecimalPoint = 0
         Me.txtCFNCIPLTopTotal.Enabled = False
         Me.txtCFNCIPLTopTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -483,8 +483,8 @@ Partial Class W_CashFlow_Working
         '
         'txtMIAcqDispTotal
         '
-        Me.txtMIAcqDispTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtMIAcqDispTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Integers
+        Me.txtMIAcqDispTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMIAcqDispTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtMIAcqDispTotal.DecimalPoint = 0
         Me.txtMIAcqDispTotal.Enabled = False
         Me.txtMIAcqDispTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -819,8 +819,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFNonCash2ForexTotal
         '
-        Me.txtCFNonCash2ForexTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtCFNonCash2ForexTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Integers
+        Me.txtCFNonCash2ForexTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFNonCash2ForexTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtCFNonCash2ForexTotal.DecimalPoint = 0
         Me.txtCFNonCash2ForexTotal.Enabled = False
         Me.txtCFNonCash2ForexTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -834,8 +834,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFNonCash2Total
         '
-        Me.txtCFNonCash2Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtCFNonCash2Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Integers
+        Me.txtCFNonCash2Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFNonCash2Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtCFNonCash2Total.DecimalPoint = 0
         Me.txtCFNonCash2Total.Enabled = False
         Me.txtCFNonCash2Total.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

@@ -306,8 +306,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFNonCash1Total
         '
-        Me.txtCFNonCash1Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtCFNonCash1Total.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberOnly
+        Me.txtCFNonCash1Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCFNonCash1Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFNonCash1Total.DecimalPoint = 0
         Me.txtCFNonCash1Total.Enabled = False
         Me.txtCFNonCash1Total.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -603,8 +603,8 @@ Partial Class W_CashFlow_Working
         '
         'numAvrClosingRate
         '
-        Me.numAvrClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Not_Allow
-        Me.numAvrClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberDecimal
+        Me.numAvrClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numAvrClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAvrClosingRate.DecimalPoint = 7
         Me.numAvrClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAvrClosingRate.Location = New System.Drawing.Point(423, 29)

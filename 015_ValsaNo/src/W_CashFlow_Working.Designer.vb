@@ -770,8 +770,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFTrf3BottomForexEquityTotal
         '
-        Me.txtCFTrf3BottomForexEquityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.None
-        Me.txtCFTrf3BottomForexEquityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtCFTrf3BottomForexEquityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtCFTrf3BottomForexEquityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFTrf3BottomForexEquityTotal.DecimalPoint = 0
         Me.txtCFTrf3BottomForexEquityTotal.Enabled = False
         Me.txtCFTrf3BottomForexEquityTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -786,8 +786,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFTrf3BottomForexTotal
         '
-        Me.txtCFTrf3BottomForexTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.None
-        Me.txtCFTrf3BottomForexTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtCFTrf3BottomForexTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtCFTrf3BottomForexTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFTrf3BottomForexTotal.DecimalPoint = 0
         Me.txtCFTrf3BottomForexTotal.Enabled = False
         Me.txtCFTrf3BottomForexTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -843,8 +843,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFTrf3BottomEquityTotal
         '
-        Me.txtCFTrf3BottomEquityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.None
-        Me.txtCFTrf3BottomEquityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtCFTrf3BottomEquityTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtCFTrf3BottomEquityTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFTrf3BottomEquityTotal.DecimalPoint = 0
         Me.txtCFTrf3BottomEquityTotal.Enabled = False
         Me.txtCFTrf3BottomEquityTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -858,8 +858,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFTrf3BottomTotal
         '
-        Me.txtCFTrf3BottomTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.None
-        Me.txtCFTrf3BottomTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtCFTrf3BottomTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtCFTrf3BottomTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFTrf3BottomTotal.DecimalPoint = 0
         Me.txtCFTrf3BottomTotal.Enabled = False
         Me.txtCFTrf3BottomTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -883,8 +883,8 @@ Partial Class W_CashFlow_Working
         '
         'txtCFTrf3Total
         '
-        Me.txtCFTrf3Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.None
-        Me.txtCFTrf3Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtCFTrf3Total.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtCFTrf3Total.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCFTrf3Total.DecimalPoint = 0
         Me.txtCFTrf3Total.Enabled = False
         Me.txtCFTrf3Total.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

@@ -232,7 +232,7 @@ Partial Class W_Compare_Journal
         Me.cboRoundCA.assemblyName = ""
         Me.cboRoundCA.BackColor = System.Drawing.Color.Transparent
         Me.cboRoundCA.ConnectionString = Nothing
-        Me.cboRoundCA.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboRoundCA.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRoundCA.DecimalPoint = 0
         Me.cboRoundCA.IncludeField = Nothing
         Me.cboRoundCA.IncludeID = False
@@ -241,7 +241,7 @@ Partial Class W_Compare_Journal
         Me.cboRoundCA.MaxLength = Nothing
         Me.cboRoundCA.Name = "cboRoundCA"
         Me.cboRoundCA.OrderBy = Nothing
-        Me.cboRoundCA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextQuerry
+        Me.cboRoundCA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRoundCA.ReturnValue = Nothing
         Me.cboRoundCA.RowsPerPage = 0
         Me.cboRoundCA.SetQuerry = Nothing
@@ -258,7 +258,7 @@ Partial Class W_Compare_Journal
         Me.cboRoundCL.assemblyName = ""
         Me.cboRoundCL.BackColor = System.Drawing.Color.Transparent
         Me.cboRoundCL.ConnectionString = Nothing
-        Me.cboRoundCL.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboRoundCL.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRoundCL.DecimalPoint = 0
         Me.cboRoundCL.IncludeField = Nothing
         Me.cboRoundCL.IncludeID = False
@@ -267,7 +267,7 @@ Partial Class W_Compare_Journal
         Me.cboRoundCL.MaxLength = Nothing
         Me.cboRoundCL.Name = "cboRoundCL"
         Me.cboRoundCL.OrderBy = Nothing
-        Me.cboRoundCL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextQuerry
+        Me.cboRoundCL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRoundCL.ReturnValue = Nothing
         Me.cboRoundCL.RowsPerPage = 0
         Me.cboRoundCL.SetQuerry = Nothing
@@ -284,7 +284,7 @@ Partial Class W_Compare_Journal
         Me.cboRoundBizSgmt.assemblyName = ""
         Me.cboRoundBizSgmt.BackColor = System.Drawing.Color.Transparent
         Me.cboRoundBizSgmt.ConnectionString = Nothing
-        Me.cboRoundBizSgmt.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboRoundBizSgmt.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRoundBizSgmt.DecimalPoint = 0
         Me.cboRoundBizSgmt.IncludeField = Nothing
         Me.cboRoundBizSgmt.IncludeID = False
@@ -293,7 +293,7 @@ Partial Class W_Compare_Journal
         Me.cboRoundBizSgmt.MaxLength = Nothing
         Me.cboRoundBizSgmt.Name = "cboRoundBizSgmt"
         Me.cboRoundBizSgmt.OrderBy = Nothing
-        Me.cboRoundBizSgmt.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextQuerry
+        Me.cboRoundBizSgmt.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRoundBizSgmt.ReturnValue = Nothing
         Me.cboRoundBizSgmt.RowsPerPage = 0
         Me.cboRoundBizSgmt.SetQuerry = Nothing
@@ -310,7 +310,7 @@ Partial Class W_Compare_Journal
         Me.cboRoundCOACode.assemblyName = "ObreRix"
         Me.cboRoundCOACode.BackColor = System.Drawing.Color.Transparent
         Me.cboRoundCOACode.ConnectionString = Nothing
-        Me.cboRoundCOACode.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboRoundCOACode.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRoundCOACode.DecimalPoint = 0
         Me.cboRoundCOACode.IncludeField = Nothing
         Me.cboRoundCOACode.IncludeID = False
@@ -319,7 +319,7 @@ Partial Class W_Compare_Journal
         Me.cboRoundCOACode.MaxLength = Nothing
         Me.cboRoundCOACode.Name = "cboRoundCOACode"
         Me.cboRoundCOACode.OrderBy = Nothing
-        Me.cboRoundCOACode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextQuerry
+        Me.cboRoundCOACode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRoundCOACode.ReturnValue = Nothing
         Me.cboRoundCOACode.RowsPerPage = 0
         Me.cboRoundCOACode.SetQuerry = Nothing
@@ -415,7 +415,7 @@ Partial Class W_Compare_Journal
         '
         'txtRoundingVarinace
         '
-        Me.txtRoundingVarinace.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtRoundingVarinace.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRoundingVarinace.Enabled = False
         Me.txtRoundingVarinace.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRoundingVarinace.Location = New System.Drawing.Point(706, 305)
@@ -426,7 +426,7 @@ Partial Class W_Compare_Journal
         '
         'txtTotalTBAmt
         '
-        Me.txtTotalTBAmt.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtTotalTBAmt.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalTBAmt.Enabled = False
         Me.txtTotalTBAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalTBAmt.Location = New System.Drawing.Point(393, 305)
@@ -533,7 +533,7 @@ Partial Class W_Compare_Journal
         Me.cboCustomerAssets.assemblyName = ""
         Me.cboCustomerAssets.BackColor = System.Drawing.Color.Transparent
         Me.cboCustomerAssets.ConnectionString = Nothing
-        Me.cboCustomerAssets.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboCustomerAssets.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCustomerAssets.DecimalPoint = 0
         Me.cboCustomerAssets.IncludeField = Nothing
         Me.cboCustomerAssets.IncludeID = False
@@ -542,7 +542,7 @@ Partial Class W_Compare_Journal
         Me.cboCustomerAssets.MaxLength = Nothing
         Me.cboCustomerAssets.Name = "cboCustomerAssets"
         Me.cboCustomerAssets.OrderBy = Nothing
-        Me.cboCustomerAssets.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextQuerry
+        Me.cboCustomerAssets.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCustomerAssets.ReturnValue = Nothing
         Me.cboCustomerAssets.RowsPerPage = 0
         Me.cboCustomerAssets.SetQuerry = Nothing
@@ -559,7 +559,7 @@ Partial Class W_Compare_Journal
         Me.cboCustomerLocation.assemblyName = ""
         Me.cboCustomerLocation.BackColor = System.Drawing.Color.Transparent
         Me.cboCustomerLocation.ConnectionString = Nothing
-        Me.cboCustomerLocation.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboCustomerLocation.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCustomerLocation.DecimalPoint = 0
         Me.cboCustomerLocation.IncludeField = Nothing
         Me.cboCustomerLocation.IncludeID = False
@@ -568,7 +568,7 @@ Partial Class W_Compare_Journal
         Me.cboCustomerLocation.MaxLength = Nothing
         Me.cboCustomerLocation.Name = "cboCustomerLocation"
         Me.cboCustomerLocation.OrderBy = Nothing
-        Me.cboCustomerLocation.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextQuerry
+        Me.cboCustomerLocation.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCustomerLocation.ReturnValue = Nothing
         Me.cboCustomerLocation.RowsPerPage = 0
         Me.cboCustomerLocation.SetQuerry = Nothing
@@ -585,7 +585,7 @@ Partial Class W_Compare_Journal
         Me.cboBusinessSegment.assemblyName = ""
         Me.cboBusinessSegment.BackColor = System.Drawing.Color.Transparent
         Me.cboBusinessSegment.ConnectionString = Nothing
-        Me.cboBusinessSegment.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboBusinessSegment.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBusinessSegment.DecimalPoint = 0
         Me.cboBusinessSegment.IncludeField = Nothing
         Me.cboBusinessSegment.IncludeID = False
@@ -594,7 +594,7 @@ Partial Class W_Compare_Journal
         Me.cboBusinessSegment.MaxLength = Nothing
         Me.cboBusinessSegment.Name = "cboBusinessSegment"
         Me.cboBusinessSegment.OrderBy = Nothing
-        Me.cboBusinessSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextQuerry
+        Me.cboBusinessSegment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBusinessSegment.ReturnValue = Nothing
         Me.cboBusinessSegment.RowsPerPage = 0
         Me.cboBusinessSegment.SetQuerry = Nothing
@@ -611,7 +611,7 @@ Partial Class W_Compare_Journal
         Me.cboAccCode.assemblyName = "ObreRix"
         Me.cboAccCode.BackColor = System.Drawing.Color.Transparent
         Me.cboAccCode.ConnectionString = Nothing
-        Me.cboAccCode.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboAccCode.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAccCode.DecimalPoint = 0
         Me.cboAccCode.IncludeField = Nothing
         Me.cboAccCode.IncludeID = False
@@ -620,7 +620,7 @@ Partial Class W_Compare_Journal
         Me.cboAccCode.MaxLength = Nothing
         Me.cboAccCode.Name = "cboAccCode"
         Me.cboAccCode.OrderBy = Nothing
-        Me.cboAccCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextQuerry
+        Me.cboAccCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAccCode.ReturnValue = Nothing
         Me.cboAccCode.RowsPerPage = 0
         Me.cboAccCode.SetQuerry = Nothing
@@ -769,7 +769,7 @@ Partial Class W_Compare_Journal
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -778,7 +778,7 @@ Partial Class W_Compare_Journal
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextQuerry
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -903,8 +903,8 @@ Partial Class W_Compare_Journal
         '
         'numAvrRate
         '
-        Me.numAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.numAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAvrRate.DecimalPoint = 13
         Me.numAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAvrRate.Location = New System.Drawing.Point(474, 142)
@@ -916,7 +916,7 @@ Partial Class W_Compare_Journal
         '
         'numAvrDesc
         '
-        Me.numAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAvrDesc.Enabled = False
         Me.numAvrDesc.Location = New System.Drawing.Point(323, 142)
         Me.numAvrDesc.Name = "numAvrDesc"
@@ -926,7 +926,7 @@ Partial Class W_Compare_Journal
         '
         'numAvrCode
         '
-        Me.numAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAvrCode.Enabled = False
         Me.numAvrCode.Location = New System.Drawing.Point(256, 142)
         Me.numAvrCode.Name = "numAvrCode"
@@ -946,8 +946,8 @@ Partial Class W_Compare_Journal
         '
         'numClosingRate
         '
-        Me.numClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.numClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numClosingRate.DecimalPoint = 13
         Me.numClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numClosingRate.Location = New System.Drawing.Point(474, 116)
@@ -959,7 +959,7 @@ Partial Class W_Compare_Journal
         '
         'numClosingDesc
         '
-        Me.numClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numClosingDesc.Enabled = False
         Me.numClosingDesc.Location = New System.Drawing.Point(323, 116)
         Me.numClosingDesc.Name = "numClosingDesc"
@@ -969,7 +969,7 @@ Partial Class W_Compare_Journal
         '
         'numClosingCode
         '
-        Me.numClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numClosingCode.Enabled = False
         Me.numClosingCode.Location = New System.Drawing.Point(256, 116)
         Me.numClosingCode.Name = "numClosingCode"
@@ -985,7 +985,7 @@ Partial Class W_Compare_Journal
         Me.cboVersion.assemblyName = ""
         Me.cboVersion.BackColor = System.Drawing.Color.Transparent
         Me.cboVersion.ConnectionString = Nothing
-        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboVersion.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboVersion.DecimalPoint = 0
         Me.cboVersion.IncludeField = Nothing
         Me.cboVersion.IncludeID = False
@@ -994,7 +994,7 @@ Partial Class W_Compare_Journal
         Me.cboVersion.MaxLength = Nothing
         Me.cboVersion.Name = "cboVersion"
         Me.cboVersion.OrderBy = Nothing
-        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextQuerry
+        Me.cboVersion.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboVersion.ReturnValue = Nothing
         Me.cboVersion.RowsPerPage = 0
         Me.cboVersion.SetQuerry = Nothing
@@ -1031,7 +1031,7 @@ Partial Class W_Compare_Journal
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -1040,7 +1040,7 @@ Partial Class W_Compare_Journal
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TextQuerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -1067,7 +1067,7 @@ Partial Class W_Compare_Journal
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -1076,7 +1076,7 @@ Partial Class W_Compare_Journal
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Date]
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.[Normal]
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -1127,7 +1127,7 @@ Partial Class W_Compare_Journal
         '
         'txtAggregate
         '
-        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtAggregate.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregate.Location = New System.Drawing.Point(306, 371)
         Me.txtAggregate.MaxLength = 100
         Me.txtAggregate.Name = "txtAggregate"

@@ -178,7 +178,7 @@ Partial Class W_OCISubgroup
         Me.cboInvestingCo.assemblyName = "ObreRix"
         Me.cboInvestingCo.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestingCo.ConnectionString = Nothing
-        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterStringType
+        Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestingCo.DecimalPoint = 0
         Me.cboInvestingCo.IncludeField = Nothing
         Me.cboInvestingCo.IncludeID = False
@@ -187,7 +187,7 @@ Partial Class W_OCISubgroup
         Me.cboInvestingCo.MaxLength = Nothing
         Me.cboInvestingCo.Name = "cboInvestingCo"
         Me.cboInvestingCo.OrderBy = Nothing
-        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DefaultQuery
+        Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestingCo.ReturnValue = Nothing
         Me.cboInvestingCo.RowsPerPage = 0
         Me.cboInvestingCo.SetQuerry = Nothing
@@ -406,7 +406,7 @@ Partial Class W_OCISubgroup
         Me.cboShareHolding.assemblyName = "ObreRix"
         Me.cboShareHolding.BackColor = System.Drawing.Color.Transparent
         Me.cboShareHolding.ConnectionString = Nothing
-        Me.cboShareHolding.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterStringType
+        Me.cboShareHolding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboShareHolding.DecimalPoint = 0
         Me.cboShareHolding.IncludeField = Nothing
         Me.cboShareHolding.IncludeID = False
@@ -415,7 +415,7 @@ Partial Class W_OCISubgroup
         Me.cboShareHolding.MaxLength = Nothing
         Me.cboShareHolding.Name = "cboShareHolding"
         Me.cboShareHolding.OrderBy = Nothing
-        Me.cboShareHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DefaultQuery
+        Me.cboShareHolding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboShareHolding.ReturnValue = Nothing
         Me.cboShareHolding.RowsPerPage = 0
         Me.cboShareHolding.SetQuerry = Nothing
@@ -435,7 +435,7 @@ Partial Class W_OCISubgroup
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.CharacterStringType
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(195, 162)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -500,7 +500,7 @@ Partial Class W_OCISubgroup
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterStringType
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -509,7 +509,7 @@ Partial Class W_OCISubgroup
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DefaultQuery
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -526,7 +526,7 @@ Partial Class W_OCISubgroup
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.CharacterStringType
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -535,7 +535,7 @@ Partial Class W_OCISubgroup
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.PeriodQuery
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing

@@ -462,8 +462,8 @@ Partial Public Class clsBatchCashFlowExtra
                 'assign parameters
                 prmFolderName.Value = Trim(txtLocation.Text)
                 prmLoginId.Value = LoginId
-                prmExportOption.Value = cboExportOption.get_Text("ParameterID")
-                prmImportOption.Value = cboImportOption.get_Text("ParameterID")
+                prmExportOption.Value = cboExportOption.Text("ParameterID")
+                prmImportOption.Value = cboImportOption.Text("ParameterID")
                 prmCashFlowDefaultCode.Direction = ParameterDirection.Output
 
                 'execute store procedure to save record

@@ -150,7 +150,7 @@ Public Class clsCommonCode
 
             sErrorMsg = ""
 
-            sFinPeriodCode = pf_EscapeQuote(cboEffectivePeriod.get_Text("Fin_Period_Code"))
+            sFinPeriodCode = pf_EscapeQuote(cboEffectivePeriod.Text("Fin_Period_Code"))
 
             Dim sSQL As String
             ' The end date of the period picked in cboEffectivePeriod; every rejection below
@@ -174,7 +174,7 @@ Public Class clsCommonCode
             End With
 
 
-            sEntityCode = pf_EscapeQuote(cboEntity.get_Text("Fin_Entity_Main_Code"))
+            sEntityCode = pf_EscapeQuote(cboEntity.Text("Fin_Entity_Main_Code"))
             ' With no period passed in, the period code is resolved from CurrentYear (matched on
             ' FiscalYear) and CurrentPeriod (matched on FiscalPeriod). Quotes are doubled by hand,
             ' the same way pf_EscapeQuote does.
@@ -967,7 +967,7 @@ Public Class clsCommonCode
                                "      INNER JOIN M_Entity_Main WITH (NOLOCK) ON" & _
                                "      M_Entity_Details_Industries.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code" & _
                                " WHERE M_Industries.GroupCode = '" & clsData.GroupId & "' AND" & _
-                               "       M_Entity_Main.Fin_Entity_Main_Code ='" & pf_EscapeQuote(cboEntity.get_Text("FIn_Entity_Main_Code")) & "' "
+                               "       M_Entity_Main.Fin_Entity_Main_Code ='" & pf_EscapeQuote(cboEntity.Text("FIn_Entity_Main_Code")) & "' "
                 Case 5 'Customer Location
                     sSQLCode = "SELECT DISTINCT M_Country.Fin_CountryCode, M_Country.Description" & _
                                " FROM M_Entity_Details_Country_Location WITH (NOLOCK) INNER JOIN M_Country WITH (NOLOCK) ON" & _
@@ -975,7 +975,7 @@ Public Class clsCommonCode
                                "      INNER JOIN M_Entity_Main WITH (NOLOCK) ON" & _
                                "      M_Entity_Details_Country_Location.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code" & _
                                " WHERE M_Entity_Main.Group_Code='" & clsData.GroupId & "' AND" & _
-                               "       M_Entity_Main.Fin_Entity_Main_Code ='" & pf_EscapeQuote(cboEntity.get_Text("FIn_Entity_Main_Code")) & "' "
+                               "       M_Entity_Main.Fin_Entity_Main_Code ='" & pf_EscapeQuote(cboEntity.Text("FIn_Entity_Main_Code")) & "' "
                 Case 6 'Assets Location
                     sSQLCode = "SELECT DISTINCT M_Country.Fin_CountryCode, M_Country.Description" & _
                                " FROM M_Entity_Details_Country_Assets WITH (NOLOCK) INNER JOIN M_Country WITH (NOLOCK) ON" & _
@@ -983,7 +983,7 @@ Public Class clsCommonCode
                                "      INNER JOIN M_Entity_Main WITH (NOLOCK) ON" & _
                                "      M_Entity_Details_Country_Assets.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code" & _
                                " WHERE M_Entity_Main.Group_Code='" & clsData.GroupId & "' AND" & _
-                               "       M_Entity_Main.Fin_Entity_Main_Code ='" & pf_EscapeQuote(cboEntity.get_Text("FIn_Entity_Main_Code")) & "' "
+                               "       M_Entity_Main.Fin_Entity_Main_Code ='" & pf_EscapeQuote(cboEntity.Text("FIn_Entity_Main_Code")) & "' "
             End Select
 
             gf_GetSegmentLookUpString = sSQLCode
@@ -1649,7 +1649,7 @@ Public Class clsCommonCode
             ErrorProvider.Clear()
 
             Dim iError As Integer = 0
-            Dim sEntityCode As String = cboEntity.get_Text("Fin_Entity_Main_Code")
+            Dim sEntityCode As String = cboEntity.Text("Fin_Entity_Main_Code")
 
             ' Kept as "0" when the group has no M_GroupProfile_Extra row; the tag comparisons
             ' below then compare against "0".

@@ -104,8 +104,8 @@ Public Class clsDRAVEVIOForex
             prmTotal_Output_NCI = New SqlParameter("@Total_Output_NCI", SqlDbType.Float)
 
             prmGroupCode.Value = GroupId
-            prmPeriod.Value = cboPeriod.get_Text("Fin_Period_Code")
-            prmEntityCode.Value = cboEntity.get_Text("Fin_Entity_Main_Code")
+            prmPeriod.Value = cboPeriod.Text("Fin_Period_Code")
+            prmEntityCode.Value = cboEntity.Text("Fin_Entity_Main_Code")
             prmTotal_Output_NCI.Direction = ParameterDirection.Output
 
             '***Get Import Forex Rate
@@ -164,7 +164,7 @@ Public Class clsDRAVEVIOForex
 
             ' Three values are passed so every query variant can bind. Only the quarter query uses
             ' @p2.
-            dSet = ExecuteParameterizedDataset(sSQL, GroupId, prmPeriod.Value, cboPeriod.get_Text("Fin_Period_Code"))
+            dSet = ExecuteParameterizedDataset(sSQL, GroupId, prmPeriod.Value, cboPeriod.Text("Fin_Period_Code"))
             With dSet
                 If .Tables.Count > 0 Then
                     With .Tables(0)
@@ -338,7 +338,7 @@ Public Class clsDRAVEVIOForex
             "     Trx_OtherCategory.Fin_OtherCategoryCode = Trx_OtherSubCategory.Fin_OtherCategoryCode WHERE Trx_OtherCategory.GroupCode = @p0 AND " & _
             "      Fin_OtherSubCategoryCode = @p1"
 
-            lDataSet = ExecuteParameterizedDataset(sSQL, GroupId, cboSubCategory.get_Text("Fin_OtherSubCategoryCode"))
+            lDataSet = ExecuteParameterizedDataset(sSQL, GroupId, cboSubCategory.Text("Fin_OtherSubCategoryCode"))
         Catch ex As Exception
 
         End Try

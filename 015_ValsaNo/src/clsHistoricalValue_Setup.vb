@@ -134,7 +134,7 @@ Public Class clsHistoricalValue_Setup
                 GroupCodeParamValue.Value = GroupId
                 CurrentYearParamValue.Value = CurrentYear
 
-                cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoreProcedure
+                cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
 
                 With cboPeriod
 
@@ -162,7 +162,7 @@ Public Class clsHistoricalValue_Setup
 
             Else
 
-                cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Append
+                cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
 
                 With cboPeriod
                     .ConnectionString = strConnection

@@ -222,9 +222,9 @@ Public Class clsIntercoOffsetSubGroupBatch
 
 
             ' gf_InitializeYTDMov runs only when the import option's ParameterID is "2".
-            If cboImportOption.get_Text("ParameterID") = "2" Then
+            If cboImportOption.Text("ParameterID") = "2" Then
                 'Add on if the insertion is Adjustment Movement Only
-                If Not pclsAutomationIntercoOffset.gf_InitializeYTDMov(currentCacheDT, excemptErrors, cboPeriod.get_Text("Fin_Period_Code")) Then
+                If Not pclsAutomationIntercoOffset.gf_InitializeYTDMov(currentCacheDT, excemptErrors, cboPeriod.Text("Fin_Period_Code")) Then
                     ' strErrorMsg is always empty at this point, so the generic message is shown.
                     If strErrorMsg = "" Then strErrorMsg = "An error occurs while import Interco Bal/Tranx Data transaction"
                     dgvDetail.Rows(intRow).Cells("Status").Value = strErrorMsg
@@ -287,7 +287,7 @@ Public Class clsIntercoOffsetSubGroupBatch
             Dim intYear, intPeriod As String
             intYear = ""
             intPeriod = ""
-            gs_RetrieveFinancialYearNPeriod(cboPeriod.get_Text("Fin_Period_Code"), intYear, intPeriod)
+            gs_RetrieveFinancialYearNPeriod(cboPeriod.Text("Fin_Period_Code"), intYear, intPeriod)
             ' The audit entry is written before saving, so it remains even if the save below
             ' fails. When the audit insert fails, Status keeps its previous message.
             If gf_AuditTrialInsert(sFormName, txtFileName.Text, "", "", "", "", "", "", "", "", "", intYear, intPeriod, "", "Import", False, "") = False Then Return False

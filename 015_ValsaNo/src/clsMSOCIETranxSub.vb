@@ -39,8 +39,8 @@ Public Class clsMSOCIETranxSub
     ''' <summary>
     ''' intialize form
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DralaNor_DataGridView_Ext, _
-                                    ByRef cboMainCategory As DralaNor_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridView_Ext, _
+                                    ByRef cboMainCategory As FMerge_LookUp) As Boolean
         Try
             '----------------procerdure to retreive detail information-----------------
             Dim sSQL As String
@@ -92,9 +92,9 @@ Public Class clsMSOCIETranxSub
     ''' <param name="txtSubCategoryCode"></param>
     ''' <param name="txtDescription"></param>
     Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
-                                ByRef txtSubCategoryCode As DralaNor_TextBox, _
-                                ByRef txtDescription As DralaNor_TextBox, _
-                                ByRef cboMainCategory As DralaNor_LookUp, _
+                                ByRef txtSubCategoryCode As FMerge_TextBox, _
+                                ByRef txtDescription As FMerge_TextBox, _
+                                ByRef cboMainCategory As FMerge_LookUp, _
                                 ByRef sFinSubCategoryCode As String) As Boolean
         Try
             ' Markers from an earlier attempt are cleared first, so only the current failure is
@@ -162,7 +162,7 @@ Public Class clsMSOCIETranxSub
 
 
     Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef iType As Integer, _
-                                 ByRef txtValidatedObj As DralaNor_TextBox, _
+                                 ByRef txtValidatedObj As FMerge_TextBox, _
                                  ByRef sFinCode As String) As Boolean
         Try
             ' Clearing again here is harmless because the calling checks have all passed by this
@@ -276,9 +276,9 @@ Public Class clsMSOCIETranxSub
     ''' <param name="txtSubCategoryCode"></param>
     ''' <param name="txtDescription"></param>
     Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, _
-                                  ByRef txtSubCategoryCode As DralaNor_TextBox, _
-                                  ByRef txtDescription As DralaNor_TextBox, _
-                                  ByRef cboMainCategory As DralaNor_LookUp, _
+                                  ByRef txtSubCategoryCode As FMerge_TextBox, _
+                                  ByRef txtDescription As FMerge_TextBox, _
+                                  ByRef cboMainCategory As FMerge_LookUp, _
                                   ByRef chkRptBlankRow As CheckBox, _
                                   ByRef sFormName As String) As Boolean
         Try
@@ -410,9 +410,9 @@ Public Class clsMSOCIETranxSub
     ''' <param name="txtSubCategoryCode"></param>
     ''' <param name="txtDescription"></param>
     Public Overloads Function gf_RetrieveRecord(ByRef sFinSubCategoryCode As String, _
-                                  ByRef txtSubCategoryCode As DralaNor_TextBox, _
-                                  ByRef txtDescription As DralaNor_TextBox, _
-                                  ByRef cboMainCategory As DralaNor_LookUp, _
+                                  ByRef txtSubCategoryCode As FMerge_TextBox, _
+                                  ByRef txtDescription As FMerge_TextBox, _
+                                  ByRef cboMainCategory As FMerge_LookUp, _
                                   ByRef chkRptBlankRow As CheckBox) As Boolean
         Try
             gf_RetrieveRecord = True

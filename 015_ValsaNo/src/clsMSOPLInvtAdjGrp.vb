@@ -35,8 +35,8 @@ Public Class clsMSOPLInvtAdjGrp
     ''' <summary>
     ''' This binds the group list to the summary grid, then rebuilds and fills the setup grid.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.DralaNor_DataGridView_Ext, _
-                                    ByRef dgvSetup As DrateTix.DralaNor_DataGridViewEntry, _
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, _
+                                    ByRef dgvSetup As DrateTix.FMerge_DataGridViewEntry, _
                                     ByRef sFinCode As String, _
                                     ByRef chkShowAll As CheckBox) As Boolean
         Try
@@ -80,7 +80,7 @@ Public Class clsMSOPLInvtAdjGrp
     ''' accounts, then applies row visibility. Exceptions are swallowed, so a failed load leaves the
     ''' grid partly filled.
     ''' </summary>
-    Private Function gf_initializedgvSetup(ByRef dgvSetup As DrateTix.DralaNor_DataGridViewEntry, _
+    Private Function gf_initializedgvSetup(ByRef dgvSetup As DrateTix.FMerge_DataGridViewEntry, _
                                             ByRef sFinCode As String, _
                                             ByRef chkShowAll As CheckBox) As Boolean
         Try
@@ -208,7 +208,7 @@ Public Class clsMSOPLInvtAdjGrp
     ''' This sets row visibility only and does not change any Select values. It can be called again
     ''' when chkShowAll changes.
     ''' </summary>
-    Public Function gf_initializeSetup(ByRef dgvSetup As DrateTix.DralaNor_DataGridViewEntry, _
+    Public Function gf_initializeSetup(ByRef dgvSetup As DrateTix.FMerge_DataGridViewEntry, _
                                         ByRef sFinCode As String, _
                                         ByRef chkShowAll As CheckBox) As Boolean
         Try
@@ -251,10 +251,10 @@ Public Class clsMSOPLInvtAdjGrp
     ''' least one selected setup, and no two selected setups sharing a closing-inventory account.
     ''' </summary>
     Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
-                                ByRef txtCode As DrateTix.DralaNor_TextBox, _
-                                 ByRef txtDesc As DrateTix.DralaNor_TextBox, _
+                                ByRef txtCode As DrateTix.FMerge_TextBox, _
+                                 ByRef txtDesc As DrateTix.FMerge_TextBox, _
                                  ByRef sFinCode As String, _
-                                 ByRef dgvSetup As DrateTix.DralaNor_DataGridViewEntry) As Boolean
+                                 ByRef dgvSetup As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
             Dim iSelect As Integer
             Dim dtDupDetail As DataTable
@@ -481,7 +481,7 @@ Public Class clsMSOPLInvtAdjGrp
     ''' returns False when a match exists or when the query fails.
     ''' </summary>
     Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
-                                   ByRef txtObjext As DrateTix.DralaNor_TextBox, _
+                                   ByRef txtObjext As DrateTix.FMerge_TextBox, _
                                    ByRef sFinCode As String, _
                                    ByRef iType As Integer) As Boolean
         Try
@@ -538,9 +538,9 @@ Public Class clsMSOPLInvtAdjGrp
     ''' detail links are replaced.
     ''' </summary>
     Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, _
-                                  ByRef txtCode As DrateTix.DralaNor_TextBox, _
-                                  ByRef txtDesc As DrateTix.DralaNor_TextBox, _
-                                  ByRef dgvSetup As DrateTix.DralaNor_DataGridViewEntry, _
+                                  ByRef txtCode As DrateTix.FMerge_TextBox, _
+                                  ByRef txtDesc As DrateTix.FMerge_TextBox, _
+                                  ByRef dgvSetup As DrateTix.FMerge_DataGridViewEntry, _
                                   ByRef sFormName As String) As Boolean
         Try
             Dim sSQL As String
@@ -636,7 +636,7 @@ Public Class clsMSOPLInvtAdjGrp
         End Try
     End Function
     Private Function pf_SaveDetail(ByRef sFinCode As String, _
-                                    ByRef dgvSetup As DrateTix.DralaNor_DataGridViewEntry) As Boolean
+                                    ByRef dgvSetup As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Dim sSQL As String
         Dim paramGrpCode As SqlParameter
         Dim paramCode As SqlParameter
@@ -758,9 +758,9 @@ Public Class clsMSOPLInvtAdjGrp
     ''' linked setups, then applies row visibility. It returns False only on an exception.
     ''' </summary>
     Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, _
-                                       ByRef txtCode As DrateTix.DralaNor_TextBox, _
-                                       ByRef txtDesc As DrateTix.DralaNor_TextBox, _
-                                       ByRef dgvSetup As DrateTix.DralaNor_DataGridViewEntry, _
+                                       ByRef txtCode As DrateTix.FMerge_TextBox, _
+                                       ByRef txtDesc As DrateTix.FMerge_TextBox, _
+                                       ByRef dgvSetup As DrateTix.FMerge_DataGridViewEntry, _
                                        ByRef chkShowAll As CheckBox) As Boolean
         Try
             Dim dsGroup As DataSet

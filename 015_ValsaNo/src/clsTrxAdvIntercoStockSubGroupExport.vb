@@ -240,10 +240,10 @@ Public Class clsTrxAdvIntercoStockSubGroupExport
             If cboExclusion.Visible = True Then
                 ' The exclusion code is read only when the lookup is visible. Otherwise it
                 ' stays empty, and no pairs are excluded.
-                strExcludeCode = cboExclusion.get_Text("Fin_AdvInterco_StockExclude_Code")
+                strExcludeCode = cboExclusion.Text("Fin_AdvInterco_StockExclude_Code")
             End If
 
-            strExportOption = cboExportOption.get_Text("ParameterID")
+            strExportOption = cboExportOption.Text("ParameterID")
 
             strErrorMsg = ""
             ' Columns are rebuilt on every export so that the tables start empty and have the
@@ -449,7 +449,7 @@ Public Class clsTrxAdvIntercoStockSubGroupExport
             Dim sqlPExportOption As SqlParameter = New SqlParameter("@ExportOption", SqlDbType.Int)
 
             sqlPGroupCode.Value = GroupId
-            sqlPFinPeriodCode.Value = cboPeriod.get_Text("Fin_Period_Code")
+            sqlPFinPeriodCode.Value = cboPeriod.Text("Fin_Period_Code")
             ' All three parameters are typed Int. The export option text and the period code
             ' are converted when the command runs, so a non-numeric value fails the call.
             sqlPExportOption.Value = sExportOption

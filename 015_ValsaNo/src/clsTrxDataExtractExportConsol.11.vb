@@ -57,13 +57,13 @@ Partial Public Class clsTrxDataExtractExportConsol : Inherits FMergeBusiness.cls
 
             'Entity type, 1=Fin_Entity, 2=Fin_Cost
             strH = ""
-            strH = cboRptGrpEntity1.get_Text("Fin_Entity_Main_Code")
+            strH = cboRptGrpEntity1.Text("Fin_Entity_Main_Code")
             ' Only the part before the first "|" is used as the code, so "A01|X" gives "A01". A
             ' value without "|" is used whole.
             aryH = strH.Split("|")
             strRptGrpEntity1 = aryH(0)
             ' Only Etype "1" sets the flag. Any other value, including empty, leaves it False.
-            If cboRptGrpEntity1.get_Text("Etype") = "1" Then
+            If cboRptGrpEntity1.Text("Etype") = "1" Then
                 blnRptGrpEntity1 = True
             Else
                 blnRptGrpEntity1 = False
@@ -71,10 +71,10 @@ Partial Public Class clsTrxDataExtractExportConsol : Inherits FMergeBusiness.cls
 
             'Entity type, 1=Fin_Entity, 2=Fin_Cost
             strH = ""
-            strH = cboRptGrpEntity2.get_Text("Fin_Entity_Main_Code")
+            strH = cboRptGrpEntity2.Text("Fin_Entity_Main_Code")
             aryH = strH.Split("|")
             strRptGrpEntity2 = aryH(0)
-            If cboRptGrpEntity2.get_Text("Etype") = "1" Then
+            If cboRptGrpEntity2.Text("Etype") = "1" Then
                 blnRptGrpEntity2 = True
             Else
                 blnRptGrpEntity2 = False
@@ -84,10 +84,10 @@ Partial Public Class clsTrxDataExtractExportConsol : Inherits FMergeBusiness.cls
             If cboBudgetRptGrpEntity1.Text.Trim <> "" Then
                 'Entity type, 1=Fin_Entity, 2=Fin_Cost
                 strH = ""
-                strH = cboBudgetRptGrpEntity1.get_Text("Fin_Entity_Main_Code")
+                strH = cboBudgetRptGrpEntity1.Text("Fin_Entity_Main_Code")
                 aryH = strH.Split("|")
                 strBudgetRptGrpEntity1 = aryH(0)
-                If cboBudgetRptGrpEntity1.get_Text("Etype") = "1" Then
+                If cboBudgetRptGrpEntity1.Text("Etype") = "1" Then
                     blnBudgetRptGrpEntity1 = True
                 Else
                     blnBudgetRptGrpEntity1 = False
@@ -99,10 +99,10 @@ Partial Public Class clsTrxDataExtractExportConsol : Inherits FMergeBusiness.cls
             If cboBudgetRptGrpEntity2.Text.Trim <> "" Then
                 'Entity type, 1=Fin_Entity, 2=Fin_Cost
                 strH = ""
-                strH = cboBudgetRptGrpEntity2.get_Text("Fin_Entity_Main_Code")
+                strH = cboBudgetRptGrpEntity2.Text("Fin_Entity_Main_Code")
                 aryH = strH.Split("|")
                 strBudgetRptGrpEntity2 = aryH(0)
-                If cboBudgetRptGrpEntity2.get_Text("Etype") = "1" Then
+                If cboBudgetRptGrpEntity2.Text("Etype") = "1" Then
                     blnBudgetRptGrpEntity2 = True
                 Else
                     blnBudgetRptGrpEntity2 = False
@@ -111,7 +111,7 @@ Partial Public Class clsTrxDataExtractExportConsol : Inherits FMergeBusiness.cls
                 strBudgetRptGrpEntity2 = "0"
             End If
 
-            strTemplatePackCode = cboTemplatePack.get_Text("Fin_DataExtractExport_TemptPack_Code")
+            strTemplatePackCode = cboTemplatePack.Text("Fin_DataExtractExport_TemptPack_Code")
             Dim blnValidateComplete As Boolean = False
             Dim blnValidateWorksheet As Boolean = False
             Dim excelFileName As String = txtDefaultLoc.Text.Trim

@@ -297,12 +297,12 @@ Public Class clsTrxIntercoOffSetSubGroupExport
             If cboExclusion.Visible Then
                 ' The export needs the key column of the lookup, not the Description it
                 ' displays.
-                sFinIntercoOffSetExcludeCode = cboExclusion.get_Text("Fin_Interco_OffSetExclude_Code")
+                sFinIntercoOffSetExcludeCode = cboExclusion.Text("Fin_Interco_OffSetExclude_Code")
             End If
 
             ' ParameterID of the chosen option is passed to the stored procedure as
             ' @ExportOption.
-            sExportOption = cboExportOption.get_Text("ParameterID")
+            sExportOption = cboExportOption.Text("ParameterID")
             sRetrieveErrorMsg = ""
             ' The columns must be rebuilt before gf_InitializeExcel runs, because its row
             ' assignments address these column names.
@@ -591,7 +591,7 @@ Public Class clsTrxIntercoOffSetSubGroupExport
             objParam1.Value = GroupId
             ' The period key comes from the Fin_Period_Code column of the lookup, not from the
             ' text it displays.
-            objParam2.Value = cboPeriod.get_Text("Fin_Period_Code")
+            objParam2.Value = cboPeriod.Text("Fin_Period_Code")
             objParam3.Value = sExportOption
 
             dsExport = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, _

@@ -29,7 +29,7 @@ Partial Public Class clsWCashFlowWorking
             Dim strSubCategoryCode As String
             Dim dR_GLRates() As DataRow
 
-            strSubCategoryCode = cboSubCategory.get_Text("Fin_SubCategoryCode")
+            strSubCategoryCode = cboSubCategory.Text("Fin_SubCategoryCode")
 
             Dim dtGLRates As New DataTable
             ' The fiscal year and period values and dtGLRates are read by every detail row below,

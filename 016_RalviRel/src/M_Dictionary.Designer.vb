@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_Dictionary
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -25,10 +25,10 @@ Partial Class M_Dictionary
         Me.components = New System.ComponentModel.Container
         Me.Label13 = New System.Windows.Forms.Label
         Me.lblItem = New System.Windows.Forms.Label
-        Me.txtExcelDescription = New DrateTix.DralaNor_TextBox
+        Me.txtExcelDescription = New DrateTix.FMerge_TextBox
         Me.Label4 = New System.Windows.Forms.Label
         Me.lblExcelDescription = New System.Windows.Forms.Label
-        Me.txtDescription = New DrateTix.DralaNor_TextBox
+        Me.txtDescription = New DrateTix.FMerge_TextBox
         Me.Label1 = New System.Windows.Forms.Label
         Me.lblDescription = New System.Windows.Forms.Label
         Me.ErrorProvider = New System.Windows.Forms.ErrorProvider(Me.components)
@@ -44,7 +44,7 @@ Partial Class M_Dictionary
         Me.btnExport = New System.Windows.Forms.Button
         Me.lblExport = New System.Windows.Forms.Label
         Me.FolderBrowserDialog = New System.Windows.Forms.FolderBrowserDialog
-        Me.txtFileName = New DrateTix.DralaNor_TextBox
+        Me.txtFileName = New DrateTix.FMerge_TextBox
         Me.Label5 = New System.Windows.Forms.Label
         Me.lblFileName = New System.Windows.Forms.Label
         Me.lblNote = New System.Windows.Forms.Label
@@ -159,7 +159,7 @@ Partial Class M_Dictionary
         'txtExcelDescription
         '
         Me.txtExcelDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtExcelDescription.DataType = DrateTix.DralaNor_TextBox.intDataType.CharDataType
+        Me.txtExcelDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExcelDescription.Location = New System.Drawing.Point(187, 75)
         Me.txtExcelDescription.MaxLength = 100
         Me.txtExcelDescription.Name = "txtExcelDescription"
@@ -191,7 +191,7 @@ Partial Class M_Dictionary
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.DralaNor_TextBox.intDataType.CharDataType
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(187, 101)
         Me.txtDescription.MaxLength = 100
         Me.txtDescription.Name = "txtDescription"
@@ -335,7 +335,7 @@ Partial Class M_Dictionary
         'txtFileName
         '
         Me.txtFileName.BackColor = System.Drawing.Color.LightYellow
-        Me.txtFileName.DataType = DrateTix.DralaNor_TextBox.intDataType.CharDataType
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(187, 337)
         Me.txtFileName.MaxLength = 100
         Me.txtFileName.Name = "txtFileName"
@@ -394,12 +394,12 @@ Partial Class M_Dictionary
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents txtExcelDescription As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtExcelDescription As DrateTix.FMerge_TextBox
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents lblExcelDescription As System.Windows.Forms.Label
     Friend WithEvents Label13 As System.Windows.Forms.Label
     Friend WithEvents lblItem As System.Windows.Forms.Label
-    Friend WithEvents txtDescription As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtDescription As DrateTix.FMerge_TextBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents lblDescription As System.Windows.Forms.Label
     Friend WithEvents ErrorProvider As System.Windows.Forms.ErrorProvider
@@ -415,7 +415,7 @@ Partial Class M_Dictionary
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents lblTemplate As System.Windows.Forms.Label
     Friend WithEvents FolderBrowserDialog As System.Windows.Forms.FolderBrowserDialog
-    Friend WithEvents txtFileName As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtFileName As DrateTix.FMerge_TextBox
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents lblFileName As System.Windows.Forms.Label
     Friend WithEvents lblNote As System.Windows.Forms.Label

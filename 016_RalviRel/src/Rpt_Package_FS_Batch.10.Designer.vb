@@ -1,5 +1,5 @@
 Partial Class Rpt_Package_FS_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents lblLevel3 As System.Windows.Forms.Label
     Friend WithEvents chkRemoveZero3 As System.Windows.Forms.CheckBox

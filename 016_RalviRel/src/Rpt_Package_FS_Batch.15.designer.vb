@@ -1,5 +1,5 @@
 Partial Class Rpt_Package_FS_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     Friend WithEvents cboFromYear13 As DrateTix.FMerge_LookUp
     Friend WithEvents lblFromYear13 As System.Windows.Forms.Label

@@ -64,7 +64,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType1.assemblyName = Nothing
         Me.cboFormatType1.BackColor = System.Drawing.Color.Transparent
         Me.cboFormatType1.ConnectionString = Nothing
-        Me.cboFormatType1.DataType = DrateTix.FMerge_LookUp.intDataType._Char
+        Me.cboFormatType1.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFormatType1.DecimalPoint = 0
         Me.cboFormatType1.IncludeField = Nothing
         Me.cboFormatType1.IncludeID = False
@@ -73,7 +73,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType1.MaxLength = Nothing
         Me.cboFormatType1.Name = "cboFormatType1"
         Me.cboFormatType1.OrderBy = Nothing
-        Me.cboFormatType1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Link
+        Me.cboFormatType1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFormatType1.ReturnValue = Nothing
         Me.cboFormatType1.RowsPerPage = 0
         Me.cboFormatType1.SetQuerry = Nothing
@@ -136,7 +136,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails1.assemblyName = Nothing
         Me.cboDetails1.BackColor = System.Drawing.Color.Transparent
         Me.cboDetails1.ConnectionString = Nothing
-        Me.cboDetails1.DataType = DrateTix.FMerge_LookUp.intDataType._Char
+        Me.cboDetails1.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDetails1.DecimalPoint = 0
         Me.cboDetails1.IncludeField = Nothing
         Me.cboDetails1.IncludeID = False
@@ -145,7 +145,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails1.MaxLength = Nothing
         Me.cboDetails1.Name = "cboDetails1"
         Me.cboDetails1.OrderBy = Nothing
-        Me.cboDetails1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Link
+        Me.cboDetails1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDetails1.ReturnValue = Nothing
         Me.cboDetails1.RowsPerPage = 0
         Me.cboDetails1.SetQuerry = Nothing
@@ -184,7 +184,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod1.assemblyName = Nothing
         Me.cboFromPeriod1.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod1.ConnectionString = Nothing
-        Me.cboFromPeriod1.DataType = DrateTix.FMerge_LookUp.intDataType._Char
+        Me.cboFromPeriod1.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod1.DecimalPoint = 0
         Me.cboFromPeriod1.IncludeField = Nothing
         Me.cboFromPeriod1.IncludeID = False
@@ -193,7 +193,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod1.MaxLength = Nothing
         Me.cboFromPeriod1.Name = "cboFromPeriod1"
         Me.cboFromPeriod1.OrderBy = Nothing
-        Me.cboFromPeriod1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Select_From
+        Me.cboFromPeriod1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod1.ReturnValue = Nothing
         Me.cboFromPeriod1.RowsPerPage = 0
         Me.cboFromPeriod1.SetQuerry = Nothing
@@ -270,7 +270,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel1.assemblyName = Nothing
         Me.cboLevel1.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel1.ConnectionString = Nothing
-        Me.cboLevel1.DataType = DrateTix.FMerge_LookUp.intDataType._Char
+        Me.cboLevel1.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel1.DecimalPoint = 0
         Me.cboLevel1.IncludeField = Nothing
         Me.cboLevel1.IncludeID = False
@@ -279,7 +279,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel1.MaxLength = Nothing
         Me.cboLevel1.Name = "cboLevel1"
         Me.cboLevel1.OrderBy = Nothing
-        Me.cboLevel1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Link
+        Me.cboLevel1.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel1.ReturnValue = Nothing
         Me.cboLevel1.RowsPerPage = 0
         Me.cboLevel1.SetQuerry = Nothing
@@ -426,7 +426,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType2.assemblyName = Nothing
         Me.cboFormatType2.BackColor = System.Drawing.Color.Transparent
         Me.cboFormatType2.ConnectionString = Nothing
-        Me.cboFormatType2.DataType = DrateTix.FMerge_LookUp.intDataType._Char
+        Me.cboFormatType2.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFormatType2.DecimalPoint = 0
         Me.cboFormatType2.IncludeField = Nothing
         Me.cboFormatType2.IncludeID = False
@@ -435,7 +435,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType2.MaxLength = Nothing
         Me.cboFormatType2.Name = "cboFormatType2"
         Me.cboFormatType2.OrderBy = Nothing
-        Me.cboFormatType2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Link
+        Me.cboFormatType2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFormatType2.ReturnValue = Nothing
         Me.cboFormatType2.RowsPerPage = 0
         Me.cboFormatType2.SetQuerry = Nothing
@@ -463,7 +463,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel2.assemblyName = Nothing
         Me.cboLevel2.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel2.ConnectionString = Nothing
-        Me.cboLevel2.DataType = DrateTix.FMerge_LookUp.intDataType._Char
+        Me.cboLevel2.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel2.DecimalPoint = 0
         Me.cboLevel2.IncludeField = Nothing
         Me.cboLevel2.IncludeID = False
@@ -472,7 +472,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel2.MaxLength = Nothing
         Me.cboLevel2.Name = "cboLevel2"
         Me.cboLevel2.OrderBy = Nothing
-        Me.cboLevel2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Link
+        Me.cboLevel2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel2.ReturnValue = Nothing
         Me.cboLevel2.RowsPerPage = 0
         Me.cboLevel2.SetQuerry = Nothing
@@ -535,7 +535,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails2.assemblyName = Nothing
         Me.cboDetails2.BackColor = System.Drawing.Color.Transparent
         Me.cboDetails2.ConnectionString = Nothing
-        Me.cboDetails2.DataType = DrateTix.FMerge_LookUp.intDataType._Char
+        Me.cboDetails2.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDetails2.DecimalPoint = 0
         Me.cboDetails2.IncludeField = Nothing
         Me.cboDetails2.IncludeID = False
@@ -544,7 +544,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails2.MaxLength = Nothing
         Me.cboDetails2.Name = "cboDetails2"
         Me.cboDetails2.OrderBy = Nothing
-        Me.cboDetails2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Link
+        Me.cboDetails2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDetails2.ReturnValue = Nothing
         Me.cboDetails2.RowsPerPage = 0
         Me.cboDetails2.SetQuerry = Nothing
@@ -583,7 +583,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod2.assemblyName = Nothing
         Me.cboFromPeriod2.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod2.ConnectionString = Nothing
-        Me.cboFromPeriod2.DataType = DrateTix.FMerge_LookUp.intDataType._Char
+        Me.cboFromPeriod2.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod2.DecimalPoint = 0
         Me.cboFromPeriod2.IncludeField = Nothing
         Me.cboFromPeriod2.IncludeID = False
@@ -592,7 +592,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod2.MaxLength = Nothing
         Me.cboFromPeriod2.Name = "cboFromPeriod2"
         Me.cboFromPeriod2.OrderBy = Nothing
-        Me.cboFromPeriod2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Select_From
+        Me.cboFromPeriod2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod2.ReturnValue = Nothing
         Me.cboFromPeriod2.RowsPerPage = 0
         Me.cboFromPeriod2.SetQuerry = Nothing
@@ -788,7 +788,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType3.assemblyName = Nothing
         Me.cboFormatType3.BackColor = System.Drawing.Color.Transparent
         Me.cboFormatType3.ConnectionString = Nothing
-        Me.cboFormatType3.DataType = DrateTix.FMerge_LookUp.intDataType._Char
+        Me.cboFormatType3.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFormatType3.DecimalPoint = 0
         Me.cboFormatType3.IncludeField = Nothing
         Me.cboFormatType3.IncludeID = False
@@ -797,7 +797,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType3.MaxLength = Nothing
         Me.cboFormatType3.Name = "cboFormatType3"
         Me.cboFormatType3.OrderBy = Nothing
-        Me.cboFormatType3.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Link
+        Me.cboFormatType3.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFormatType3.ReturnValue = Nothing
         Me.cboFormatType3.RowsPerPage = 0
         Me.cboFormatType3.SetQuerry = Nothing
@@ -860,7 +860,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails3.assemblyName = Nothing
         Me.cboDetails3.BackColor = System.Drawing.Color.Transparent
         Me.cboDetails3.ConnectionString = Nothing
-        Me.cboDetails3.DataType = DrateTix.FMerge_LookUp.intDataType._Char
+        Me.cboDetails3.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDetails3.DecimalPoint = 0
         Me.cboDetails3.IncludeField = Nothing
         Me.cboDetails3.IncludeID = False
@@ -869,7 +869,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails3.MaxLength = Nothing
         Me.cboDetails3.Name = "cboDetails3"
         Me.cboDetails3.OrderBy = Nothing
-        Me.cboDetails3.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Link
+        Me.cboDetails3.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDetails3.ReturnValue = Nothing
         Me.cboDetails3.RowsPerPage = 0
         Me.cboDetails3.SetQuerry = Nothing
@@ -908,7 +908,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod3.assemblyName = Nothing
         Me.cboFromPeriod3.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod3.ConnectionString = Nothing
-        Me.cboFromPeriod3.DataType = DrateTix.FMerge_LookUp.intDataType._Char
+        Me.cboFromPeriod3.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod3.DecimalPoint = 0
         Me.cboFromPeriod3.IncludeField = Nothing
         Me.cboFromPeriod3.IncludeID = False
@@ -917,7 +917,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod3.MaxLength = Nothing
         Me.cboFromPeriod3.Name = "cboFromPeriod3"
         Me.cboFromPeriod3.OrderBy = Nothing
-        Me.cboFromPeriod3.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Select_From
+        Me.cboFromPeriod3.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod3.ReturnValue = Nothing
         Me.cboFromPeriod3.RowsPerPage = 0
         Me.cboFromPeriod3.SetQuerry = Nothing

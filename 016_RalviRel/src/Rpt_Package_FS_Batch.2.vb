@@ -1,7 +1,7 @@
 Imports FMergeBusiness
 
 Partial Public Class Rpt_Package_FS_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     'Required by the Windows Form Designer
 

@@ -53,7 +53,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel3.assemblyName = Nothing
         Me.cboLevel3.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel3.ConnectionString = Nothing
-        Me.cboLevel3.DataType = DrateTix.FMerge_LookUp.intDataType.character
+        Me.cboLevel3.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel3.DecimalPoint = 0
         Me.cboLevel3.IncludeField = Nothing
         Me.cboLevel3.IncludeID = False
@@ -62,7 +62,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel3.MaxLength = Nothing
         Me.cboLevel3.Name = "cboLevel3"
         Me.cboLevel3.OrderBy = Nothing
-        Me.cboLevel3.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FixQuerry
+        Me.cboLevel3.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel3.ReturnValue = Nothing
         Me.cboLevel3.RowsPerPage = 0
         Me.cboLevel3.SetQuerry = Nothing
@@ -213,7 +213,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType4.assemblyName = Nothing
         Me.cboFormatType4.BackColor = System.Drawing.Color.Transparent
         Me.cboFormatType4.ConnectionString = Nothing
-        Me.cboFormatType4.DataType = DrateTix.FMerge_LookUp.intDataType.character
+        Me.cboFormatType4.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFormatType4.DecimalPoint = 0
         Me.cboFormatType4.IncludeField = Nothing
         Me.cboFormatType4.IncludeID = False
@@ -222,7 +222,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType4.MaxLength = Nothing
         Me.cboFormatType4.Name = "cboFormatType4"
         Me.cboFormatType4.OrderBy = Nothing
-        Me.cboFormatType4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FixQuerry
+        Me.cboFormatType4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFormatType4.ReturnValue = Nothing
         Me.cboFormatType4.RowsPerPage = 0
         Me.cboFormatType4.SetQuerry = Nothing
@@ -274,7 +274,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails4.assemblyName = Nothing
         Me.cboDetails4.BackColor = System.Drawing.Color.Transparent
         Me.cboDetails4.ConnectionString = Nothing
-        Me.cboDetails4.DataType = DrateTix.FMerge_LookUp.intDataType.character
+        Me.cboDetails4.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDetails4.DecimalPoint = 0
         Me.cboDetails4.IncludeField = Nothing
         Me.cboDetails4.IncludeID = False
@@ -283,7 +283,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails4.MaxLength = Nothing
         Me.cboDetails4.Name = "cboDetails4"
         Me.cboDetails4.OrderBy = Nothing
-        Me.cboDetails4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FixQuerry
+        Me.cboDetails4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDetails4.ReturnValue = Nothing
         Me.cboDetails4.RowsPerPage = 0
         Me.cboDetails4.SetQuerry = Nothing
@@ -439,7 +439,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel4.assemblyName = Nothing
         Me.cboLevel4.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel4.ConnectionString = Nothing
-        Me.cboLevel4.DataType = DrateTix.FMerge_LookUp.intDataType.character
+        Me.cboLevel4.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel4.DecimalPoint = 0
         Me.cboLevel4.IncludeField = Nothing
         Me.cboLevel4.IncludeID = False
@@ -448,7 +448,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel4.MaxLength = Nothing
         Me.cboLevel4.Name = "cboLevel4"
         Me.cboLevel4.OrderBy = Nothing
-        Me.cboLevel4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FixQuerry
+        Me.cboLevel4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel4.ReturnValue = Nothing
         Me.cboLevel4.RowsPerPage = 0
         Me.cboLevel4.SetQuerry = Nothing
@@ -504,7 +504,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod4.assemblyName = Nothing
         Me.cboFromPeriod4.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod4.ConnectionString = Nothing
-        Me.cboFromPeriod4.DataType = DrateTix.FMerge_LookUp.intDataType.character
+        Me.cboFromPeriod4.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod4.DecimalPoint = 0
         Me.cboFromPeriod4.IncludeField = Nothing
         Me.cboFromPeriod4.IncludeID = False
@@ -513,7 +513,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod4.MaxLength = Nothing
         Me.cboFromPeriod4.Name = "cboFromPeriod4"
         Me.cboFromPeriod4.OrderBy = Nothing
-        Me.cboFromPeriod4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Reference
+        Me.cboFromPeriod4.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod4.ReturnValue = Nothing
         Me.cboFromPeriod4.RowsPerPage = 0
         Me.cboFromPeriod4.SetQuerry = Nothing
@@ -625,7 +625,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType5.assemblyName = Nothing
         Me.cboFormatType5.BackColor = System.Drawing.Color.Transparent
         Me.cboFormatType5.ConnectionString = Nothing
-        Me.cboFormatType5.DataType = DrateTix.FMerge_LookUp.intDataType.character
+        Me.cboFormatType5.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFormatType5.DecimalPoint = 0
         Me.cboFormatType5.IncludeField = Nothing
         Me.cboFormatType5.IncludeID = False
@@ -634,7 +634,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType5.MaxLength = Nothing
         Me.cboFormatType5.Name = "cboFormatType5"
         Me.cboFormatType5.OrderBy = Nothing
-        Me.cboFormatType5.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FixQuerry
+        Me.cboFormatType5.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFormatType5.ReturnValue = Nothing
         Me.cboFormatType5.RowsPerPage = 0
         Me.cboFormatType5.SetQuerry = Nothing
@@ -686,7 +686,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails5.assemblyName = Nothing
         Me.cboDetails5.BackColor = System.Drawing.Color.Transparent
         Me.cboDetails5.ConnectionString = Nothing
-        Me.cboDetails5.DataType = DrateTix.FMerge_LookUp.intDataType.character
+        Me.cboDetails5.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDetails5.DecimalPoint = 0
         Me.cboDetails5.IncludeField = Nothing
         Me.cboDetails5.IncludeID = False
@@ -695,7 +695,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails5.MaxLength = Nothing
         Me.cboDetails5.Name = "cboDetails5"
         Me.cboDetails5.OrderBy = Nothing
-        Me.cboDetails5.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FixQuerry
+        Me.cboDetails5.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDetails5.ReturnValue = Nothing
         Me.cboDetails5.RowsPerPage = 0
         Me.cboDetails5.SetQuerry = Nothing
@@ -851,7 +851,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel5.assemblyName = Nothing
         Me.cboLevel5.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel5.ConnectionString = Nothing
-        Me.cboLevel5.DataType = DrateTix.FMerge_LookUp.intDataType.character
+        Me.cboLevel5.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel5.DecimalPoint = 0
         Me.cboLevel5.IncludeField = Nothing
         Me.cboLevel5.IncludeID = False
@@ -860,7 +860,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel5.MaxLength = Nothing
         Me.cboLevel5.Name = "cboLevel5"
         Me.cboLevel5.OrderBy = Nothing
-        Me.cboLevel5.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FixQuerry
+        Me.cboLevel5.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel5.ReturnValue = Nothing
         Me.cboLevel5.RowsPerPage = 0
         Me.cboLevel5.SetQuerry = Nothing
@@ -916,7 +916,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod5.assemblyName = Nothing
         Me.cboFromPeriod5.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod5.ConnectionString = Nothing
-        Me.cboFromPeriod5.DataType = DrateTix.FMerge_LookUp.intDataType.character
+        Me.cboFromPeriod5.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod5.DecimalPoint = 0
         Me.cboFromPeriod5.IncludeField = Nothing
         Me.cboFromPeriod5.IncludeID = False
@@ -925,7 +925,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod5.MaxLength = Nothing
         Me.cboFromPeriod5.Name = "cboFromPeriod5"
         Me.cboFromPeriod5.OrderBy = Nothing
-        Me.cboFromPeriod5.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Reference
+        Me.cboFromPeriod5.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod5.ReturnValue = Nothing
         Me.cboFromPeriod5.RowsPerPage = 0
         Me.cboFromPeriod5.SetQuerry = Nothing

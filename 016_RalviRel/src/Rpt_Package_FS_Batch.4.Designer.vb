@@ -70,7 +70,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType6.assemblyName = Nothing
         Me.cboFormatType6.BackColor = System.Drawing.Color.Transparent
         Me.cboFormatType6.ConnectionString = Nothing
-        Me.cboFormatType6.DataType = DrateTix.FMerge_LookUp.intDataType.SmallInt
+        Me.cboFormatType6.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFormatType6.DecimalPoint = 0
         Me.cboFormatType6.IncludeField = Nothing
         Me.cboFormatType6.IncludeID = False
@@ -79,7 +79,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType6.MaxLength = Nothing
         Me.cboFormatType6.Name = "cboFormatType6"
         Me.cboFormatType6.OrderBy = Nothing
-        Me.cboFormatType6.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FI_SO_Revenue_Header
+        Me.cboFormatType6.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFormatType6.ReturnValue = Nothing
         Me.cboFormatType6.RowsPerPage = 0
         Me.cboFormatType6.SetQuerry = Nothing
@@ -131,7 +131,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails6.assemblyName = Nothing
         Me.cboDetails6.BackColor = System.Drawing.Color.Transparent
         Me.cboDetails6.ConnectionString = Nothing
-        Me.cboDetails6.DataType = DrateTix.FMerge_LookUp.intDataType.SmallInt
+        Me.cboDetails6.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDetails6.DecimalPoint = 0
         Me.cboDetails6.IncludeField = Nothing
         Me.cboDetails6.IncludeID = False
@@ -140,7 +140,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails6.MaxLength = Nothing
         Me.cboDetails6.Name = "cboDetails6"
         Me.cboDetails6.OrderBy = Nothing
-        Me.cboDetails6.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FI_SO_Revenue_Header
+        Me.cboDetails6.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDetails6.ReturnValue = Nothing
         Me.cboDetails6.RowsPerPage = 0
         Me.cboDetails6.SetQuerry = Nothing
@@ -296,7 +296,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel6.assemblyName = Nothing
         Me.cboLevel6.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel6.ConnectionString = Nothing
-        Me.cboLevel6.DataType = DrateTix.FMerge_LookUp.intDataType.SmallInt
+        Me.cboLevel6.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel6.DecimalPoint = 0
         Me.cboLevel6.IncludeField = Nothing
         Me.cboLevel6.IncludeID = False
@@ -305,7 +305,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel6.MaxLength = Nothing
         Me.cboLevel6.Name = "cboLevel6"
         Me.cboLevel6.OrderBy = Nothing
-        Me.cboLevel6.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FI_SO_Revenue_Header
+        Me.cboLevel6.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel6.ReturnValue = Nothing
         Me.cboLevel6.RowsPerPage = 0
         Me.cboLevel6.SetQuerry = Nothing
@@ -361,7 +361,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod6.assemblyName = Nothing
         Me.cboFromPeriod6.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod6.ConnectionString = Nothing
-        Me.cboFromPeriod6.DataType = DrateTix.FMerge_LookUp.intDataType.SmallInt
+        Me.cboFromPeriod6.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod6.DecimalPoint = 0
         Me.cboFromPeriod6.IncludeField = Nothing
         Me.cboFromPeriod6.IncludeID = False
@@ -370,7 +370,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod6.MaxLength = Nothing
         Me.cboFromPeriod6.Name = "cboFromPeriod6"
         Me.cboFromPeriod6.OrderBy = Nothing
-        Me.cboFromPeriod6.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FCOUNTRY
+        Me.cboFromPeriod6.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod6.ReturnValue = Nothing
         Me.cboFromPeriod6.RowsPerPage = 0
         Me.cboFromPeriod6.SetQuerry = Nothing
@@ -616,7 +616,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel7.assemblyName = Nothing
         Me.cboLevel7.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel7.ConnectionString = Nothing
-        Me.cboLevel7.DataType = DrateTix.FMerge_LookUp.intDataType.SmallInt
+        Me.cboLevel7.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel7.DecimalPoint = 0
         Me.cboLevel7.IncludeField = Nothing
         Me.cboLevel7.IncludeID = False
@@ -625,7 +625,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel7.MaxLength = Nothing
         Me.cboLevel7.Name = "cboLevel7"
         Me.cboLevel7.OrderBy = Nothing
-        Me.cboLevel7.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FI_SO_Revenue_Header
+        Me.cboLevel7.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel7.ReturnValue = Nothing
         Me.cboLevel7.RowsPerPage = 0
         Me.cboLevel7.SetQuerry = Nothing
@@ -681,7 +681,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod7.assemblyName = Nothing
         Me.cboFromPeriod7.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod7.ConnectionString = Nothing
-        Me.cboFromPeriod7.DataType = DrateTix.FMerge_LookUp.intDataType.SmallInt
+        Me.cboFromPeriod7.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod7.DecimalPoint = 0
         Me.cboFromPeriod7.IncludeField = Nothing
         Me.cboFromPeriod7.IncludeID = False
@@ -690,7 +690,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod7.MaxLength = Nothing
         Me.cboFromPeriod7.Name = "cboFromPeriod7"
         Me.cboFromPeriod7.OrderBy = Nothing
-        Me.cboFromPeriod7.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FCOUNTRY
+        Me.cboFromPeriod7.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod7.ReturnValue = Nothing
         Me.cboFromPeriod7.RowsPerPage = 0
         Me.cboFromPeriod7.SetQuerry = Nothing
@@ -915,7 +915,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails8.assemblyName = Nothing
         Me.cboDetails8.BackColor = System.Drawing.Color.Transparent
         Me.cboDetails8.ConnectionString = Nothing
-        Me.cboDetails8.DataType = DrateTix.FMerge_LookUp.intDataType.SmallInt
+        Me.cboDetails8.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDetails8.DecimalPoint = 0
         Me.cboDetails8.IncludeField = Nothing
         Me.cboDetails8.IncludeID = False
@@ -924,7 +924,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails8.MaxLength = Nothing
         Me.cboDetails8.Name = "cboDetails8"
         Me.cboDetails8.OrderBy = Nothing
-        Me.cboDetails8.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FI_SO_Revenue_Header
+        Me.cboDetails8.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDetails8.ReturnValue = Nothing
         Me.cboDetails8.RowsPerPage = 0
         Me.cboDetails8.SetQuerry = Nothing
@@ -952,6 +952,6 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod8.assemblyName = Nothing
         Me.cboFromPeriod8.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod8.ConnectionString = Nothing
-        Me.cboFromPeriod8.DataType = DrateTix.FMerge_LookUp.intDataType.SmallInt
+        Me.cboFromPeriod8.DataType = DrateTix.FMerge_LookUp.intDataType.String
     End Sub
 End Class

@@ -6,7 +6,7 @@ Imports FMerge
 Imports FMergeBusiness
 #End Region
 Partial Public Class Rpt_Package_FS_Batch
-    Inherits FMerge.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Event: Form Control"
     '**************************************************************************************

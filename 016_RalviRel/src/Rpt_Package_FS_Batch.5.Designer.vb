@@ -1,5 +1,5 @@
 Partial Class Rpt_Package_FS_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -14,7 +14,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod8.MaxLength = Nothing
         Me.cboFromPeriod8.Name = "cboFromPeriod8"
         Me.cboFromPeriod8.OrderBy = Nothing
-        Me.cboFromPeriod8.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Distinct_Query
+        Me.cboFromPeriod8.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod8.ReturnValue = Nothing
         Me.cboFromPeriod8.RowsPerPage = 0
         Me.cboFromPeriod8.SetQuerry = Nothing
@@ -82,7 +82,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel8.assemblyName = Nothing
         Me.cboLevel8.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel8.ConnectionString = Nothing
-        Me.cboLevel8.DataType = DrateTix.FMerge_LookUp.intDataType.Number_Only
+        Me.cboLevel8.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel8.DecimalPoint = 0
         Me.cboLevel8.IncludeField = Nothing
         Me.cboLevel8.IncludeID = False
@@ -91,7 +91,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel8.MaxLength = Nothing
         Me.cboLevel8.Name = "cboLevel8"
         Me.cboLevel8.OrderBy = Nothing
-        Me.cboLevel8.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboLevel8.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel8.ReturnValue = Nothing
         Me.cboLevel8.RowsPerPage = 0
         Me.cboLevel8.SetQuerry = Nothing
@@ -234,7 +234,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboCFReconDesc9.assemblyName = Nothing
         Me.cboCFReconDesc9.BackColor = System.Drawing.Color.Transparent
         Me.cboCFReconDesc9.ConnectionString = Nothing
-        Me.cboCFReconDesc9.DataType = DrateTix.FMerge_LookUp.intDataType.Number_Only
+        Me.cboCFReconDesc9.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCFReconDesc9.DecimalPoint = 0
         Me.cboCFReconDesc9.IncludeField = Nothing
         Me.cboCFReconDesc9.IncludeID = False
@@ -243,7 +243,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboCFReconDesc9.MaxLength = Nothing
         Me.cboCFReconDesc9.Name = "cboCFReconDesc9"
         Me.cboCFReconDesc9.OrderBy = Nothing
-        Me.cboCFReconDesc9.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboCFReconDesc9.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboCFReconDesc9.ReturnValue = Nothing
         Me.cboCFReconDesc9.RowsPerPage = 0
         Me.cboCFReconDesc9.SetQuerry = Nothing
@@ -271,7 +271,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel9.assemblyName = Nothing
         Me.cboLevel9.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel9.ConnectionString = Nothing
-        Me.cboLevel9.DataType = DrateTix.FMerge_LookUp.intDataType.Number_Only
+        Me.cboLevel9.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel9.DecimalPoint = 0
         Me.cboLevel9.IncludeField = Nothing
         Me.cboLevel9.IncludeID = False
@@ -280,7 +280,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel9.MaxLength = Nothing
         Me.cboLevel9.Name = "cboLevel9"
         Me.cboLevel9.OrderBy = Nothing
-        Me.cboLevel9.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboLevel9.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel9.ReturnValue = Nothing
         Me.cboLevel9.RowsPerPage = 0
         Me.cboLevel9.SetQuerry = Nothing
@@ -318,7 +318,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboPeriod9.assemblyName = "ObreRix"
         Me.cboPeriod9.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod9.ConnectionString = Nothing
-        Me.cboPeriod9.DataType = DrateTix.FMerge_LookUp.intDataType.Number_Only
+        Me.cboPeriod9.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod9.DecimalPoint = 0
         Me.cboPeriod9.IncludeField = Nothing
         Me.cboPeriod9.IncludeID = False
@@ -327,7 +327,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboPeriod9.MaxLength = Nothing
         Me.cboPeriod9.Name = "cboPeriod9"
         Me.cboPeriod9.OrderBy = Nothing
-        Me.cboPeriod9.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Distinct_Query
+        Me.cboPeriod9.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod9.ReturnValue = Nothing
         Me.cboPeriod9.RowsPerPage = 0
         Me.cboPeriod9.SetQuerry = Nothing
@@ -344,7 +344,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboOptionType9.assemblyName = ""
         Me.cboOptionType9.BackColor = System.Drawing.Color.Transparent
         Me.cboOptionType9.ConnectionString = Nothing
-        Me.cboOptionType9.DataType = DrateTix.FMerge_LookUp.intDataType.Number_Only
+        Me.cboOptionType9.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOptionType9.DecimalPoint = 0
         Me.cboOptionType9.IncludeField = Nothing
         Me.cboOptionType9.IncludeID = False
@@ -353,7 +353,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboOptionType9.MaxLength = Nothing
         Me.cboOptionType9.Name = "cboOptionType9"
         Me.cboOptionType9.OrderBy = Nothing
-        Me.cboOptionType9.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboOptionType9.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOptionType9.ReturnValue = Nothing
         Me.cboOptionType9.RowsPerPage = 0
         Me.cboOptionType9.SetQuerry = Nothing
@@ -474,7 +474,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails10.assemblyName = Nothing
         Me.cboDetails10.BackColor = System.Drawing.Color.Transparent
         Me.cboDetails10.ConnectionString = Nothing
-        Me.cboDetails10.DataType = DrateTix.FMerge_LookUp.intDataType.Number_Only
+        Me.cboDetails10.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDetails10.DecimalPoint = 0
         Me.cboDetails10.IncludeField = Nothing
         Me.cboDetails10.IncludeID = False
@@ -483,7 +483,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboDetails10.MaxLength = Nothing
         Me.cboDetails10.Name = "cboDetails10"
         Me.cboDetails10.OrderBy = Nothing
-        Me.cboDetails10.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboDetails10.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboDetails10.ReturnValue = Nothing
         Me.cboDetails10.RowsPerPage = 0
         Me.cboDetails10.SetQuerry = Nothing
@@ -639,7 +639,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel10.assemblyName = Nothing
         Me.cboLevel10.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel10.ConnectionString = Nothing
-        Me.cboLevel10.DataType = DrateTix.FMerge_LookUp.intDataType.Number_Only
+        Me.cboLevel10.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel10.DecimalPoint = 0
         Me.cboLevel10.IncludeField = Nothing
         Me.cboLevel10.IncludeID = False
@@ -648,7 +648,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel10.MaxLength = Nothing
         Me.cboLevel10.Name = "cboLevel10"
         Me.cboLevel10.OrderBy = Nothing
-        Me.cboLevel10.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboLevel10.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel10.ReturnValue = Nothing
         Me.cboLevel10.RowsPerPage = 0
         Me.cboLevel10.SetQuerry = Nothing
@@ -704,7 +704,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod10.assemblyName = Nothing
         Me.cboFromPeriod10.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod10.ConnectionString = Nothing
-        Me.cboFromPeriod10.DataType = DrateTix.FMerge_LookUp.intDataType.Number_Only
+        Me.cboFromPeriod10.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod10.DecimalPoint = 0
         Me.cboFromPeriod10.IncludeField = Nothing
         Me.cboFromPeriod10.IncludeID = False
@@ -713,7 +713,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod10.MaxLength = Nothing
         Me.cboFromPeriod10.Name = "cboFromPeriod10"
         Me.cboFromPeriod10.OrderBy = Nothing
-        Me.cboFromPeriod10.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Distinct_Query
+        Me.cboFromPeriod10.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod10.ReturnValue = Nothing
         Me.cboFromPeriod10.RowsPerPage = 0
         Me.cboFromPeriod10.SetQuerry = Nothing
@@ -814,7 +814,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType11.assemblyName = Nothing
         Me.cboFormatType11.BackColor = System.Drawing.Color.Transparent
         Me.cboFormatType11.ConnectionString = Nothing
-        Me.cboFormatType11.DataType = DrateTix.FMerge_LookUp.intDataType.Number_Only
+        Me.cboFormatType11.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFormatType11.DecimalPoint = 0
         Me.cboFormatType11.IncludeField = Nothing
         Me.cboFormatType11.IncludeID = False
@@ -823,7 +823,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType11.MaxLength = Nothing
         Me.cboFormatType11.Name = "cboFormatType11"
         Me.cboFormatType11.OrderBy = Nothing
-        Me.cboFormatType11.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboFormatType11.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFormatType11.ReturnValue = Nothing
         Me.cboFormatType11.RowsPerPage = 0
         Me.cboFormatType11.SetQuerry = Nothing
@@ -957,7 +957,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel11.assemblyName = Nothing
         Me.cboLevel11.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel11.ConnectionString = Nothing
-        Me.cboLevel11.DataType = DrateTix.FMerge_LookUp.intDataType.Number_Only
+        Me.cboLevel11.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel11.DecimalPoint = 0
         Me.cboLevel11.IncludeField = Nothing
         Me.cboLevel11.IncludeID = False
@@ -966,7 +966,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel11.MaxLength = Nothing
         Me.cboLevel11.Name = "cboLevel11"
         Me.cboLevel11.OrderBy = Nothing
-        Me.cboLevel11.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboLevel11.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel11.ReturnValue = Nothing
         Me.cboLevel11.RowsPerPage = 0
         Me.cboLevel11.SetQuerry = Nothing

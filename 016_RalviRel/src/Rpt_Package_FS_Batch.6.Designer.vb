@@ -1,5 +1,5 @@
 Partial Class Rpt_Package_FS_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -49,7 +49,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod11.assemblyName = Nothing
         Me.cboFromPeriod11.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod11.ConnectionString = Nothing
-        Me.cboFromPeriod11.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboFromPeriod11.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod11.DecimalPoint = 0
         Me.cboFromPeriod11.IncludeField = Nothing
         Me.cboFromPeriod11.IncludeID = False
@@ -170,7 +170,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType12.assemblyName = Nothing
         Me.cboFormatType12.BackColor = System.Drawing.Color.Transparent
         Me.cboFormatType12.ConnectionString = Nothing
-        Me.cboFormatType12.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboFormatType12.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFormatType12.DecimalPoint = 0
         Me.cboFormatType12.IncludeField = Nothing
         Me.cboFormatType12.IncludeID = False
@@ -179,7 +179,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFormatType12.MaxLength = Nothing
         Me.cboFormatType12.Name = "cboFormatType12"
         Me.cboFormatType12.OrderBy = Nothing
-        Me.cboFormatType12.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SqlText
+        Me.cboFormatType12.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFormatType12.ReturnValue = Nothing
         Me.cboFormatType12.RowsPerPage = 0
         Me.cboFormatType12.SetQuerry = Nothing
@@ -313,7 +313,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel12.assemblyName = Nothing
         Me.cboLevel12.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel12.ConnectionString = Nothing
-        Me.cboLevel12.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboLevel12.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel12.DecimalPoint = 0
         Me.cboLevel12.IncludeField = Nothing
         Me.cboLevel12.IncludeID = False
@@ -322,7 +322,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel12.MaxLength = Nothing
         Me.cboLevel12.Name = "cboLevel12"
         Me.cboLevel12.OrderBy = Nothing
-        Me.cboLevel12.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SqlText
+        Me.cboLevel12.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel12.ReturnValue = Nothing
         Me.cboLevel12.RowsPerPage = 0
         Me.cboLevel12.SetQuerry = Nothing
@@ -378,7 +378,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod12.assemblyName = Nothing
         Me.cboFromPeriod12.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod12.ConnectionString = Nothing
-        Me.cboFromPeriod12.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboFromPeriod12.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod12.DecimalPoint = 0
         Me.cboFromPeriod12.IncludeField = Nothing
         Me.cboFromPeriod12.IncludeID = False
@@ -537,7 +537,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboGroup13.assemblyName = Nothing
         Me.cboGroup13.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup13.ConnectionString = Nothing
-        Me.cboGroup13.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGroup13.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup13.DecimalPoint = 0
         Me.cboGroup13.IncludeField = Nothing
         Me.cboGroup13.IncludeID = False
@@ -546,7 +546,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboGroup13.MaxLength = Nothing
         Me.cboGroup13.Name = "cboGroup13"
         Me.cboGroup13.OrderBy = Nothing
-        Me.cboGroup13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SqlText
+        Me.cboGroup13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup13.ReturnValue = Nothing
         Me.cboGroup13.RowsPerPage = 0
         Me.cboGroup13.SetQuerry = Nothing
@@ -574,7 +574,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboEntity13.assemblyName = Nothing
         Me.cboEntity13.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity13.ConnectionString = Nothing
-        Me.cboEntity13.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity13.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity13.DecimalPoint = 0
         Me.cboEntity13.IncludeField = Nothing
         Me.cboEntity13.IncludeID = False
@@ -583,7 +583,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboEntity13.MaxLength = Nothing
         Me.cboEntity13.Name = "cboEntity13"
         Me.cboEntity13.OrderBy = Nothing
-        Me.cboEntity13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SqlText
+        Me.cboEntity13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity13.ReturnValue = Nothing
         Me.cboEntity13.RowsPerPage = 0
         Me.cboEntity13.SetQuerry = Nothing
@@ -600,7 +600,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboAggEntity13.assemblyName = Nothing
         Me.cboAggEntity13.BackColor = System.Drawing.Color.Transparent
         Me.cboAggEntity13.ConnectionString = Nothing
-        Me.cboAggEntity13.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboAggEntity13.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAggEntity13.DecimalPoint = 0
         Me.cboAggEntity13.IncludeField = Nothing
         Me.cboAggEntity13.IncludeID = False
@@ -609,7 +609,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboAggEntity13.MaxLength = Nothing
         Me.cboAggEntity13.Name = "cboAggEntity13"
         Me.cboAggEntity13.OrderBy = Nothing
-        Me.cboAggEntity13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SqlText
+        Me.cboAggEntity13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAggEntity13.ReturnValue = Nothing
         Me.cboAggEntity13.RowsPerPage = 0
         Me.cboAggEntity13.SetQuerry = Nothing
@@ -637,7 +637,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboAggGroup13.assemblyName = Nothing
         Me.cboAggGroup13.BackColor = System.Drawing.Color.Transparent
         Me.cboAggGroup13.ConnectionString = Nothing
-        Me.cboAggGroup13.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboAggGroup13.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAggGroup13.DecimalPoint = 0
         Me.cboAggGroup13.IncludeField = Nothing
         Me.cboAggGroup13.IncludeID = False
@@ -646,7 +646,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboAggGroup13.MaxLength = Nothing
         Me.cboAggGroup13.Name = "cboAggGroup13"
         Me.cboAggGroup13.OrderBy = Nothing
-        Me.cboAggGroup13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SqlText
+        Me.cboAggGroup13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAggGroup13.ReturnValue = Nothing
         Me.cboAggGroup13.RowsPerPage = 0
         Me.cboAggGroup13.SetQuerry = Nothing
@@ -674,7 +674,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboToPeriod13.assemblyName = Nothing
         Me.cboToPeriod13.BackColor = System.Drawing.Color.Transparent
         Me.cboToPeriod13.ConnectionString = Nothing
-        Me.cboToPeriod13.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboToPeriod13.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToPeriod13.DecimalPoint = 0
         Me.cboToPeriod13.IncludeField = Nothing
         Me.cboToPeriod13.IncludeID = False
@@ -683,7 +683,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboToPeriod13.MaxLength = Nothing
         Me.cboToPeriod13.Name = "cboToPeriod13"
         Me.cboToPeriod13.OrderBy = Nothing
-        Me.cboToPeriod13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SqlText
+        Me.cboToPeriod13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToPeriod13.ReturnValue = Nothing
         Me.cboToPeriod13.RowsPerPage = 0
         Me.cboToPeriod13.SetQuerry = Nothing
@@ -711,7 +711,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboToYear13.assemblyName = Nothing
         Me.cboToYear13.BackColor = System.Drawing.Color.Transparent
         Me.cboToYear13.ConnectionString = Nothing
-        Me.cboToYear13.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboToYear13.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToYear13.DecimalPoint = 0
         Me.cboToYear13.IncludeField = Nothing
         Me.cboToYear13.IncludeID = False
@@ -720,7 +720,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboToYear13.MaxLength = Nothing
         Me.cboToYear13.Name = "cboToYear13"
         Me.cboToYear13.OrderBy = Nothing
-        Me.cboToYear13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SqlText
+        Me.cboToYear13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToYear13.ReturnValue = Nothing
         Me.cboToYear13.RowsPerPage = 0
         Me.cboToYear13.SetQuerry = Nothing
@@ -748,7 +748,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod13.assemblyName = Nothing
         Me.cboFromPeriod13.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod13.ConnectionString = Nothing
-        Me.cboFromPeriod13.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboFromPeriod13.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod13.DecimalPoint = 0
         Me.cboFromPeriod13.IncludeField = Nothing
         Me.cboFromPeriod13.IncludeID = False
@@ -757,7 +757,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod13.MaxLength = Nothing
         Me.cboFromPeriod13.Name = "cboFromPeriod13"
         Me.cboFromPeriod13.OrderBy = Nothing
-        Me.cboFromPeriod13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SqlText
+        Me.cboFromPeriod13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod13.ReturnValue = Nothing
         Me.cboFromPeriod13.RowsPerPage = 0
         Me.cboFromPeriod13.SetQuerry = Nothing
@@ -785,7 +785,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromYear13.assemblyName = Nothing
         Me.cboFromYear13.BackColor = System.Drawing.Color.Transparent
         Me.cboFromYear13.ConnectionString = Nothing
-        Me.cboFromYear13.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboFromYear13.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromYear13.DecimalPoint = 0
         Me.cboFromYear13.IncludeField = Nothing
         Me.cboFromYear13.IncludeID = False
@@ -794,7 +794,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromYear13.MaxLength = Nothing
         Me.cboFromYear13.Name = "cboFromYear13"
         Me.cboFromYear13.OrderBy = Nothing
-        Me.cboFromYear13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SqlText
+        Me.cboFromYear13.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromYear13.ReturnValue = Nothing
         Me.cboFromYear13.RowsPerPage = 0
         Me.cboFromYear13.SetQuerry = Nothing
@@ -891,7 +891,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboToPeriod14.assemblyName = Nothing
         Me.cboToPeriod14.BackColor = System.Drawing.Color.Transparent
         Me.cboToPeriod14.ConnectionString = Nothing
-        Me.cboToPeriod14.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboToPeriod14.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToPeriod14.DecimalPoint = 0
         Me.cboToPeriod14.IncludeField = Nothing
         Me.cboToPeriod14.IncludeID = False
@@ -900,7 +900,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboToPeriod14.MaxLength = Nothing
         Me.cboToPeriod14.Name = "cboToPeriod14"
         Me.cboToPeriod14.OrderBy = Nothing
-        Me.cboToPeriod14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SqlText
+        Me.cboToPeriod14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToPeriod14.ReturnValue = Nothing
         Me.cboToPeriod14.RowsPerPage = 0
         Me.cboToPeriod14.SetQuerry = Nothing

@@ -1,5 +1,5 @@
 Partial Class Rpt_Package_FS_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -49,7 +49,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboGroup14.assemblyName = Nothing
         Me.cboGroup14.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup14.ConnectionString = Nothing
-        Me.cboGroup14.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboGroup14.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup14.DecimalPoint = 0
         Me.cboGroup14.IncludeField = Nothing
         Me.cboGroup14.IncludeID = False
@@ -58,7 +58,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboGroup14.MaxLength = Nothing
         Me.cboGroup14.Name = "cboGroup14"
         Me.cboGroup14.OrderBy = Nothing
-        Me.cboGroup14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELCT
+        Me.cboGroup14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup14.ReturnValue = Nothing
         Me.cboGroup14.RowsPerPage = 0
         Me.cboGroup14.SetQuerry = Nothing
@@ -86,7 +86,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboEntity14.assemblyName = Nothing
         Me.cboEntity14.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity14.ConnectionString = Nothing
-        Me.cboEntity14.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboEntity14.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity14.DecimalPoint = 0
         Me.cboEntity14.IncludeField = Nothing
         Me.cboEntity14.IncludeID = False
@@ -95,7 +95,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboEntity14.MaxLength = Nothing
         Me.cboEntity14.Name = "cboEntity14"
         Me.cboEntity14.OrderBy = Nothing
-        Me.cboEntity14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELCT
+        Me.cboEntity14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity14.ReturnValue = Nothing
         Me.cboEntity14.RowsPerPage = 0
         Me.cboEntity14.SetQuerry = Nothing
@@ -138,7 +138,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboSortBy14.assemblyName = Nothing
         Me.cboSortBy14.BackColor = System.Drawing.Color.Transparent
         Me.cboSortBy14.ConnectionString = Nothing
-        Me.cboSortBy14.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboSortBy14.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSortBy14.DecimalPoint = 0
         Me.cboSortBy14.IncludeField = Nothing
         Me.cboSortBy14.IncludeID = False
@@ -147,7 +147,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboSortBy14.MaxLength = Nothing
         Me.cboSortBy14.Name = "cboSortBy14"
         Me.cboSortBy14.OrderBy = Nothing
-        Me.cboSortBy14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELCT
+        Me.cboSortBy14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSortBy14.ReturnValue = Nothing
         Me.cboSortBy14.RowsPerPage = 0
         Me.cboSortBy14.SetQuerry = Nothing
@@ -175,7 +175,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboAgrEntity14.assemblyName = Nothing
         Me.cboAgrEntity14.BackColor = System.Drawing.Color.Transparent
         Me.cboAgrEntity14.ConnectionString = Nothing
-        Me.cboAgrEntity14.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboAgrEntity14.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAgrEntity14.DecimalPoint = 0
         Me.cboAgrEntity14.IncludeField = Nothing
         Me.cboAgrEntity14.IncludeID = False
@@ -184,7 +184,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboAgrEntity14.MaxLength = Nothing
         Me.cboAgrEntity14.Name = "cboAgrEntity14"
         Me.cboAgrEntity14.OrderBy = Nothing
-        Me.cboAgrEntity14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELCT
+        Me.cboAgrEntity14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAgrEntity14.ReturnValue = Nothing
         Me.cboAgrEntity14.RowsPerPage = 0
         Me.cboAgrEntity14.SetQuerry = Nothing
@@ -201,7 +201,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboAgrGroup14.assemblyName = Nothing
         Me.cboAgrGroup14.BackColor = System.Drawing.Color.Transparent
         Me.cboAgrGroup14.ConnectionString = Nothing
-        Me.cboAgrGroup14.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboAgrGroup14.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAgrGroup14.DecimalPoint = 0
         Me.cboAgrGroup14.IncludeField = Nothing
         Me.cboAgrGroup14.IncludeID = False
@@ -210,7 +210,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboAgrGroup14.MaxLength = Nothing
         Me.cboAgrGroup14.Name = "cboAgrGroup14"
         Me.cboAgrGroup14.OrderBy = Nothing
-        Me.cboAgrGroup14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELCT
+        Me.cboAgrGroup14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAgrGroup14.ReturnValue = Nothing
         Me.cboAgrGroup14.RowsPerPage = 0
         Me.cboAgrGroup14.SetQuerry = Nothing
@@ -282,7 +282,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod14.assemblyName = Nothing
         Me.cboFromPeriod14.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod14.ConnectionString = Nothing
-        Me.cboFromPeriod14.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboFromPeriod14.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod14.DecimalPoint = 0
         Me.cboFromPeriod14.IncludeField = Nothing
         Me.cboFromPeriod14.IncludeID = False
@@ -291,7 +291,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod14.MaxLength = Nothing
         Me.cboFromPeriod14.Name = "cboFromPeriod14"
         Me.cboFromPeriod14.OrderBy = Nothing
-        Me.cboFromPeriod14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELCT
+        Me.cboFromPeriod14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod14.ReturnValue = Nothing
         Me.cboFromPeriod14.RowsPerPage = 0
         Me.cboFromPeriod14.SetQuerry = Nothing
@@ -319,7 +319,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboToYear14.assemblyName = Nothing
         Me.cboToYear14.BackColor = System.Drawing.Color.Transparent
         Me.cboToYear14.ConnectionString = Nothing
-        Me.cboToYear14.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboToYear14.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToYear14.DecimalPoint = 0
         Me.cboToYear14.IncludeField = Nothing
         Me.cboToYear14.IncludeID = False
@@ -328,7 +328,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboToYear14.MaxLength = Nothing
         Me.cboToYear14.Name = "cboToYear14"
         Me.cboToYear14.OrderBy = Nothing
-        Me.cboToYear14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELCT
+        Me.cboToYear14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToYear14.ReturnValue = Nothing
         Me.cboToYear14.RowsPerPage = 0
         Me.cboToYear14.SetQuerry = Nothing
@@ -356,7 +356,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromYear14.assemblyName = Nothing
         Me.cboFromYear14.BackColor = System.Drawing.Color.Transparent
         Me.cboFromYear14.ConnectionString = Nothing
-        Me.cboFromYear14.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboFromYear14.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromYear14.DecimalPoint = 0
         Me.cboFromYear14.IncludeField = Nothing
         Me.cboFromYear14.IncludeID = False
@@ -365,7 +365,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromYear14.MaxLength = Nothing
         Me.cboFromYear14.Name = "cboFromYear14"
         Me.cboFromYear14.OrderBy = Nothing
-        Me.cboFromYear14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELCT
+        Me.cboFromYear14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromYear14.ReturnValue = Nothing
         Me.cboFromYear14.RowsPerPage = 0
         Me.cboFromYear14.SetQuerry = Nothing
@@ -393,7 +393,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboView14.assemblyName = Nothing
         Me.cboView14.BackColor = System.Drawing.Color.Transparent
         Me.cboView14.ConnectionString = Nothing
-        Me.cboView14.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboView14.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboView14.DecimalPoint = 0
         Me.cboView14.IncludeField = Nothing
         Me.cboView14.IncludeID = False
@@ -402,7 +402,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboView14.MaxLength = Nothing
         Me.cboView14.Name = "cboView14"
         Me.cboView14.OrderBy = Nothing
-        Me.cboView14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELCT
+        Me.cboView14.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboView14.ReturnValue = Nothing
         Me.cboView14.RowsPerPage = 0
         Me.cboView14.SetQuerry = Nothing
@@ -527,7 +527,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboPercentageShareholding15.assemblyName = ""
         Me.cboPercentageShareholding15.BackColor = System.Drawing.Color.Transparent
         Me.cboPercentageShareholding15.ConnectionString = Nothing
-        Me.cboPercentageShareholding15.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboPercentageShareholding15.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPercentageShareholding15.DecimalPoint = 0
         Me.cboPercentageShareholding15.IncludeField = Nothing
         Me.cboPercentageShareholding15.IncludeID = False
@@ -536,7 +536,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboPercentageShareholding15.MaxLength = Nothing
         Me.cboPercentageShareholding15.Name = "cboPercentageShareholding15"
         Me.cboPercentageShareholding15.OrderBy = Nothing
-        Me.cboPercentageShareholding15.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELCT
+        Me.cboPercentageShareholding15.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPercentageShareholding15.ReturnValue = Nothing
         Me.cboPercentageShareholding15.RowsPerPage = 0
         Me.cboPercentageShareholding15.SetQuerry = Nothing
@@ -613,7 +613,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel15.assemblyName = Nothing
         Me.cboLevel15.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel15.ConnectionString = Nothing
-        Me.cboLevel15.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboLevel15.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel15.DecimalPoint = 0
         Me.cboLevel15.IncludeField = Nothing
         Me.cboLevel15.IncludeID = False
@@ -622,7 +622,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboLevel15.MaxLength = Nothing
         Me.cboLevel15.Name = "cboLevel15"
         Me.cboLevel15.OrderBy = Nothing
-        Me.cboLevel15.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELCT
+        Me.cboLevel15.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel15.ReturnValue = Nothing
         Me.cboLevel15.RowsPerPage = 0
         Me.cboLevel15.SetQuerry = Nothing
@@ -678,7 +678,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod15.assemblyName = Nothing
         Me.cboFromPeriod15.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod15.ConnectionString = Nothing
-        Me.cboFromPeriod15.DataType = DrateTix.FMerge_LookUp.intDataType.TextString
+        Me.cboFromPeriod15.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod15.DecimalPoint = 0
         Me.cboFromPeriod15.IncludeField = Nothing
         Me.cboFromPeriod15.IncludeID = False
@@ -687,7 +687,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod15.MaxLength = Nothing
         Me.cboFromPeriod15.Name = "cboFromPeriod15"
         Me.cboFromPeriod15.OrderBy = Nothing
-        Me.cboFromPeriod15.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DSELT
+        Me.cboFromPeriod15.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod15.ReturnValue = Nothing
         Me.cboFromPeriod15.RowsPerPage = 0
         Me.cboFromPeriod15.SetQuerry = Nothing

@@ -1,7 +1,7 @@
 Imports FMergeBusiness
 
 Partial Public Class Rpt_Package_FS_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
 #Region "Event Sum 1: Balance Sheet"
     Private Sub cboLevel11_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboLevel11.TextChanged

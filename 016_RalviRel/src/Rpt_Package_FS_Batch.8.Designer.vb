@@ -1,5 +1,5 @@
 Partial Class Rpt_Package_FS_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -50,7 +50,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboEntity16.assemblyName = Nothing
         Me.cboEntity16.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity16.ConnectionString = Nothing
-        Me.cboEntity16.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboEntity16.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity16.DecimalPoint = 0
         Me.cboEntity16.IncludeField = Nothing
         Me.cboEntity16.IncludeID = False
@@ -59,7 +59,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboEntity16.MaxLength = Nothing
         Me.cboEntity16.Name = "cboEntity16"
         Me.cboEntity16.OrderBy = Nothing
-        Me.cboEntity16.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.DataTable
+        Me.cboEntity16.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity16.ReturnValue = Nothing
         Me.cboEntity16.RowsPerPage = 0
         Me.cboEntity16.SetQuerry = Nothing
@@ -115,7 +115,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod16.assemblyName = Nothing
         Me.cboFromPeriod16.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod16.ConnectionString = Nothing
-        Me.cboFromPeriod16.DataType = DrateTix.FMerge_LookUp.intDataType.Char
+        Me.cboFromPeriod16.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod16.DecimalPoint = 0
         Me.cboFromPeriod16.IncludeField = Nothing
         Me.cboFromPeriod16.IncludeID = False
@@ -124,7 +124,7 @@ Partial Class Rpt_Package_FS_Batch
         Me.cboFromPeriod16.MaxLength = Nothing
         Me.cboFromPeriod16.Name = "cboFromPeriod16"
         Me.cboFromPeriod16.OrderBy = Nothing
-        Me.cboFromPeriod16.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SingleVariable
+        Me.cboFromPeriod16.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod16.ReturnValue = Nothing
         Me.cboFromPeriod16.RowsPerPage = 0
         Me.cboFromPeriod16.SetQuerry = Nothing

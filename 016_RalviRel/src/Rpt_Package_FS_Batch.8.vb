@@ -261,7 +261,7 @@ Partial Public Class Rpt_Package_FS_Batch
         rdObj = CType(sender, RadioButton)
 
         ' Set before the Checked test, so the handler of the option being unchecked sets it too.
-        cboFromPeriod1.QuerryType = FMerge_LookUp.intQuerryType.gcTransactionDate
+        cboFromPeriod1.QuerryType = FMerge_LookUp.intQuerryType.Normal
 
         If rdObj.Checked = True Then
             ' An empty kind is passed, and the label takes its text from
@@ -332,7 +332,7 @@ Partial Public Class Rpt_Package_FS_Batch
 
         rdObj = CType(sender, RadioButton)
 
-        cboFromPeriod2.QuerryType = FMerge_LookUp.intQuerryType.gcTransactionDate
+        cboFromPeriod2.QuerryType = FMerge_LookUp.intQuerryType.Normal
 
         If rdObj.Checked = True Then
             clsExtended.gf_retrieveLookUpPeriod(cboFromPeriod2, "")
@@ -395,7 +395,7 @@ Partial Public Class Rpt_Package_FS_Batch
 
         rdObj = CType(sender, RadioButton)
 
-        cboFromPeriod3.QuerryType = FMerge_LookUp.intQuerryType.gcTransactionDate
+        cboFromPeriod3.QuerryType = FMerge_LookUp.intQuerryType.Normal
 
         If rdObj.Checked = True Then
             clsExtended.gf_retrieveLookUpPeriod(cboFromPeriod3, "")

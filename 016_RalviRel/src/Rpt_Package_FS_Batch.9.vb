@@ -6,7 +6,7 @@ Imports FMergeBusiness.clsExtended
 Imports FMergeBusiness.clsData
 
 Partial Public Class Rpt_Package_FS_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
 #Region " Attributes "
 #End Region

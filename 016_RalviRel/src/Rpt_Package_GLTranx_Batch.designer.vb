@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_Package_GLTranx_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -184,7 +184,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         Me.cboFromPeriod.assemblyName = "ObreRix"
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -193,7 +193,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.GetRecord_By_AutoNum
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -220,7 +220,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -229,7 +229,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -250,7 +250,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.None
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Location = New System.Drawing.Point(120, 58)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True
@@ -346,7 +346,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         Me.cboExcludeActivity.assemblyName = ""
         Me.cboExcludeActivity.BackColor = System.Drawing.Color.Transparent
         Me.cboExcludeActivity.ConnectionString = Nothing
-        Me.cboExcludeActivity.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboExcludeActivity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboExcludeActivity.DecimalPoint = 0
         Me.cboExcludeActivity.IncludeField = Nothing
         Me.cboExcludeActivity.IncludeID = False
@@ -355,7 +355,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         Me.cboExcludeActivity.MaxLength = Nothing
         Me.cboExcludeActivity.Name = "cboExcludeActivity"
         Me.cboExcludeActivity.OrderBy = Nothing
-        Me.cboExcludeActivity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboExcludeActivity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboExcludeActivity.ReturnValue = Nothing
         Me.cboExcludeActivity.RowsPerPage = 0
         Me.cboExcludeActivity.SetQuerry = Nothing
@@ -376,7 +376,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.None
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(120, 156)
         Me.txtFileName.Name = "txtFileName"
         Me.txtFileName.Size = New System.Drawing.Size(300, 20)
@@ -416,7 +416,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         '
         'txtSuffix
         '
-        Me.txtSuffix.DataType = DrateTix.FMerge_TextBox.intDataType.None
+        Me.txtSuffix.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtSuffix.Location = New System.Drawing.Point(120, 132)
         Me.txtSuffix.MaxLength = 5
         Me.txtSuffix.Name = "txtSuffix"
@@ -431,7 +431,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         Me.cboEntity.assemblyName = ""
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -440,7 +440,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -467,7 +467,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         Me.cboLevel.assemblyName = ""
         Me.cboLevel.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel.ConnectionString = Nothing
-        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboLevel.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboLevel.DecimalPoint = 0
         Me.cboLevel.IncludeField = Nothing
         Me.cboLevel.IncludeID = False
@@ -476,7 +476,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         Me.cboLevel.MaxLength = Nothing
         Me.cboLevel.Name = "cboLevel"
         Me.cboLevel.OrderBy = Nothing
-        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboLevel.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel.ReturnValue = Nothing
         Me.cboLevel.RowsPerPage = 0
         Me.cboLevel.SetQuerry = Nothing
@@ -513,7 +513,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         Me.cboToPeriod.assemblyName = "ObreRix"
         Me.cboToPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboToPeriod.ConnectionString = Nothing
-        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToPeriod.DecimalPoint = 0
         Me.cboToPeriod.IncludeField = Nothing
         Me.cboToPeriod.IncludeID = False
@@ -522,7 +522,7 @@ Partial Class Rpt_Package_GLTranx_Batch
         Me.cboToPeriod.MaxLength = Nothing
         Me.cboToPeriod.Name = "cboToPeriod"
         Me.cboToPeriod.OrderBy = Nothing
-        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.GetRecord_By_AutoNum
+        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToPeriod.ReturnValue = Nothing
         Me.cboToPeriod.RowsPerPage = 0
         Me.cboToPeriod.SetQuerry = Nothing

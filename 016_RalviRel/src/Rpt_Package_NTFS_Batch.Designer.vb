@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_Package_NTFS_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -226,7 +226,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.FM_String
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -235,7 +235,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FM_StoreProcedure
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -256,7 +256,7 @@ Partial Class Rpt_Package_NTFS_Batch
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.FM_String
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Location = New System.Drawing.Point(120, 57)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True
@@ -346,7 +346,7 @@ Partial Class Rpt_Package_NTFS_Batch
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.FM_String
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(120, 151)
         Me.txtFileName.Name = "txtFileName"
         Me.txtFileName.Size = New System.Drawing.Size(326, 20)
@@ -386,7 +386,7 @@ Partial Class Rpt_Package_NTFS_Batch
         '
         'txtSuffix
         '
-        Me.txtSuffix.DataType = DrateTix.FMerge_TextBox.intDataType.FM_String
+        Me.txtSuffix.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtSuffix.Location = New System.Drawing.Point(120, 128)
         Me.txtSuffix.MaxLength = 5
         Me.txtSuffix.Name = "txtSuffix"
@@ -401,7 +401,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboEntity.assemblyName = Nothing
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.FM_String
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -410,7 +410,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FM_StoreProcedure
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -427,7 +427,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.FM_String
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -436,7 +436,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FM_StoreProcedure
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -475,7 +475,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboTransaction.assemblyName = Nothing
         Me.cboTransaction.BackColor = System.Drawing.Color.Transparent
         Me.cboTransaction.ConnectionString = Nothing
-        Me.cboTransaction.DataType = DrateTix.FMerge_LookUp.intDataType.FM_String
+        Me.cboTransaction.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTransaction.DecimalPoint = 0
         Me.cboTransaction.IncludeField = Nothing
         Me.cboTransaction.IncludeID = False
@@ -484,7 +484,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboTransaction.MaxLength = Nothing
         Me.cboTransaction.Name = "cboTransaction"
         Me.cboTransaction.OrderBy = Nothing
-        Me.cboTransaction.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FM_StoreProcedure
+        Me.cboTransaction.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboTransaction.ReturnValue = Nothing
         Me.cboTransaction.RowsPerPage = 0
         Me.cboTransaction.SetQuerry = Nothing
@@ -512,7 +512,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboView.assemblyName = Nothing
         Me.cboView.BackColor = System.Drawing.Color.Transparent
         Me.cboView.ConnectionString = Nothing
-        Me.cboView.DataType = DrateTix.FMerge_LookUp.intDataType.FM_String
+        Me.cboView.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboView.DecimalPoint = 0
         Me.cboView.IncludeField = Nothing
         Me.cboView.IncludeID = False
@@ -521,7 +521,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboView.MaxLength = Nothing
         Me.cboView.Name = "cboView"
         Me.cboView.OrderBy = Nothing
-        Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FM_StoreProcedure
+        Me.cboView.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboView.ReturnValue = Nothing
         Me.cboView.RowsPerPage = 0
         Me.cboView.SetQuerry = Nothing
@@ -549,7 +549,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboCategory.assemblyName = Nothing
         Me.cboCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboCategory.ConnectionString = Nothing
-        Me.cboCategory.DataType = DrateTix.FMerge_LookUp.intDataType.FM_String
+        Me.cboCategory.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboCategory.DecimalPoint = 0
         Me.cboCategory.IncludeField = Nothing
         Me.cboCategory.IncludeID = False
@@ -558,7 +558,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboCategory.MaxLength = Nothing
         Me.cboCategory.Name = "cboCategory"
         Me.cboCategory.OrderBy = Nothing
-        Me.cboCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.FM_StoreProcedure
+        Me.cboCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboCategory.ReturnValue = Nothing
         Me.cboCategory.RowsPerPage = 0
         Me.cboCategory.SetQuerry = Nothing
@@ -586,7 +586,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.FM_String
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -595,7 +595,7 @@ Partial Class Rpt_Package_NTFS_Batch
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL_QUERRY
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing

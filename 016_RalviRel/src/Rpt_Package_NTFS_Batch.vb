@@ -3,7 +3,7 @@ Imports FMergeBusiness
 Imports MelbeTor
 
 Public Class Rpt_Package_NTFS_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
     Private pclsRptPackageNTFSBatch As New clsRptPackageNTFSBatch
     Private pclsEntity As New clsEntity
     Private pclsRptPackageCommon As New clsRptPackageCommon

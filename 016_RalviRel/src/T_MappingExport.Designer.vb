@@ -99,7 +99,7 @@ Partial Class T_MappingExport
         'txtExportLocation
         '
         Me.txtExportLocation.BackColor = System.Drawing.Color.White
-        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.StringDataType
+        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExportLocation.Enabled = False
         Me.txtExportLocation.Location = New System.Drawing.Point(115, 58)
         Me.txtExportLocation.Name = "txtExportLocation"
@@ -134,7 +134,7 @@ Partial Class T_MappingExport
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.StringDataType
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(115, 84)
         Me.txtFileName.MaxLength = 100
         Me.txtFileName.Name = "txtFileName"

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_Automation_CurrencySchedule
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -26,15 +26,15 @@ Partial Class Trx_Automation_CurrencySchedule
         Me.rbtnExport = New System.Windows.Forms.RadioButton
         Me.rbtnImport = New System.Windows.Forms.RadioButton
         Me.btnBrowse = New System.Windows.Forms.Button
-        Me.txtDefaultLoc = New DrateTix.DralaNor_TextBox
+        Me.txtDefaultLoc = New DrateTix.FMerge_TextBox
         Me.lblLocation = New System.Windows.Forms.Label
         Me.ProgressBar = New System.Windows.Forms.ProgressBar
-        Me.txtFileName = New DrateTix.DralaNor_TextBox
+        Me.txtFileName = New DrateTix.FMerge_TextBox
         Me.chkDefaultName = New System.Windows.Forms.CheckBox
         Me.lblFileName = New System.Windows.Forms.Label
         Me.pnlCheckBox = New System.Windows.Forms.Panel
         Me.lblPeriod = New System.Windows.Forms.Label
-        Me.cboPeriod = New DrateTix.DralaNor_LookUp
+        Me.cboPeriod = New DrateTix.FMerge_LookUp
         Me.btnSetDefaultDir = New System.Windows.Forms.Button
         Me.tabInfomation.SuspendLayout()
         Me.tabpSummary.SuspendLayout()
@@ -141,7 +141,7 @@ Partial Class Trx_Automation_CurrencySchedule
         'txtDefaultLoc
         '
         Me.txtDefaultLoc.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtDefaultLoc.DataType = DrateTix.DralaNor_TextBox.intDataType.TextType
+        Me.txtDefaultLoc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDefaultLoc.Enabled = False
         Me.txtDefaultLoc.Location = New System.Drawing.Point(122, 86)
         Me.txtDefaultLoc.Name = "txtDefaultLoc"
@@ -168,7 +168,7 @@ Partial Class Trx_Automation_CurrencySchedule
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.DralaNor_TextBox.intDataType.TextType
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(122, 114)
         Me.txtFileName.Name = "txtFileName"
         Me.txtFileName.Size = New System.Drawing.Size(326, 20)
@@ -222,7 +222,7 @@ Partial Class Trx_Automation_CurrencySchedule
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.TextType
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -231,7 +231,7 @@ Partial Class Trx_Automation_CurrencySchedule
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.ChooseValuefromList
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -269,14 +269,14 @@ Partial Class Trx_Automation_CurrencySchedule
     Friend WithEvents rbtnExport As System.Windows.Forms.RadioButton
     Friend WithEvents rbtnImport As System.Windows.Forms.RadioButton
     Friend WithEvents btnBrowse As System.Windows.Forms.Button
-    Friend WithEvents txtDefaultLoc As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtDefaultLoc As DrateTix.FMerge_TextBox
     Friend WithEvents lblLocation As System.Windows.Forms.Label
     Friend WithEvents ProgressBar As System.Windows.Forms.ProgressBar
-    Friend WithEvents txtFileName As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtFileName As DrateTix.FMerge_TextBox
     Friend WithEvents chkDefaultName As System.Windows.Forms.CheckBox
     Friend WithEvents lblFileName As System.Windows.Forms.Label
     Friend WithEvents pnlCheckBox As System.Windows.Forms.Panel
     Friend WithEvents lblPeriod As System.Windows.Forms.Label
-    Friend WithEvents cboPeriod As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
     Friend WithEvents btnSetDefaultDir As System.Windows.Forms.Button
 End Class

@@ -58,7 +58,7 @@ Public Class Trx_Automation_CurrencySchedule
         cboPeriodLookUp_DataCompleteBinding(Me.cboPeriod)
     End Sub
 
-    Private Sub cboPeriodLookUp_DataCompleteBinding(ByRef cboPeriodLookUp As DrateTix.DralaNor_LookUp)
+    Private Sub cboPeriodLookUp_DataCompleteBinding(ByRef cboPeriodLookUp As DrateTix.FMerge_LookUp)
         With cboPeriodLookUp.frmLookUpDGV.dgvLookUp
             ' ReturnValue picks which column set is adjusted. A column name missing from the grid
             ' returns Nothing, and setting a property on it throws.

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_Automation_XBRLCOA
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -26,15 +26,15 @@ Partial Class Trx_Automation_XBRLCOA
         Me.rbtnExport = New System.Windows.Forms.RadioButton()
         Me.rbtnImport = New System.Windows.Forms.RadioButton()
         Me.btnBrowse = New System.Windows.Forms.Button()
-        Me.txtDefaultLoc = New DrateTix.DralaNor_TextBox()
+        Me.txtDefaultLoc = New DrateTix.FMerge_TextBox()
         Me.lblLocation = New System.Windows.Forms.Label()
         Me.ProgressBar = New System.Windows.Forms.ProgressBar()
-        Me.txtFileName = New DrateTix.DralaNor_TextBox()
+        Me.txtFileName = New DrateTix.FMerge_TextBox()
         Me.chkDefaultName = New System.Windows.Forms.CheckBox()
         Me.lblFileName = New System.Windows.Forms.Label()
         Me.pnlCheckBox = New System.Windows.Forms.Panel()
         Me.chkAllowReimport = New System.Windows.Forms.CheckBox()
-        Me.cboXBRLSet = New DrateTix.DralaNor_LookUp()
+        Me.cboXBRLSet = New DrateTix.FMerge_LookUp()
         Me.lblXBRLSet = New System.Windows.Forms.Label()
         Me.tabInfomation.SuspendLayout()
         Me.tabpSummary.SuspendLayout()
@@ -134,7 +134,7 @@ Partial Class Trx_Automation_XBRLCOA
         'txtDefaultLoc
         '
         Me.txtDefaultLoc.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtDefaultLoc.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtDefaultLoc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDefaultLoc.Enabled = False
         Me.txtDefaultLoc.Location = New System.Drawing.Point(122, 83)
         Me.txtDefaultLoc.Name = "txtDefaultLoc"
@@ -161,7 +161,7 @@ Partial Class Trx_Automation_XBRLCOA
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.DralaNor_TextBox.intDataType.String
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(122, 111)
         Me.txtFileName.Name = "txtFileName"
         Me.txtFileName.Size = New System.Drawing.Size(326, 20)
@@ -216,7 +216,7 @@ Partial Class Trx_Automation_XBRLCOA
         Me.cboXBRLSet.assemblyName = "ValsaNo"
         Me.cboXBRLSet.BackColor = System.Drawing.Color.Transparent
         Me.cboXBRLSet.ConnectionString = Nothing
-        Me.cboXBRLSet.DataType = DrateTix.DralaNor_LookUp.intDataType.String
+        Me.cboXBRLSet.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboXBRLSet.DecimalPoint = 0
         Me.cboXBRLSet.IncludeField = Nothing
         Me.cboXBRLSet.IncludeID = False
@@ -225,7 +225,7 @@ Partial Class Trx_Automation_XBRLCOA
         Me.cboXBRLSet.MaxLength = Nothing
         Me.cboXBRLSet.Name = "cboXBRLSet"
         Me.cboXBRLSet.OrderBy = Nothing
-        Me.cboXBRLSet.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.LookupFromLocalTable
+        Me.cboXBRLSet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboXBRLSet.ReturnValue = Nothing
         Me.cboXBRLSet.RowsPerPage = 0
         Me.cboXBRLSet.SetQuerry = Nothing
@@ -266,14 +266,14 @@ Partial Class Trx_Automation_XBRLCOA
     Friend WithEvents rbtnExport As System.Windows.Forms.RadioButton
     Friend WithEvents rbtnImport As System.Windows.Forms.RadioButton
     Friend WithEvents btnBrowse As System.Windows.Forms.Button
-    Friend WithEvents txtDefaultLoc As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtDefaultLoc As DrateTix.FMerge_TextBox
     Friend WithEvents lblLocation As System.Windows.Forms.Label
     Friend WithEvents ProgressBar As System.Windows.Forms.ProgressBar
-    Friend WithEvents txtFileName As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtFileName As DrateTix.FMerge_TextBox
     Friend WithEvents chkDefaultName As System.Windows.Forms.CheckBox
     Friend WithEvents lblFileName As System.Windows.Forms.Label
     Friend WithEvents pnlCheckBox As System.Windows.Forms.Panel
     Friend WithEvents chkAllowReimport As System.Windows.Forms.CheckBox
-    Friend WithEvents cboXBRLSet As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboXBRLSet As DrateTix.FMerge_LookUp
     Friend WithEvents lblXBRLSet As System.Windows.Forms.Label
 End Class

@@ -8,7 +8,7 @@ Imports FMergeBusiness.FileLayer
 Imports FMergeBusiness.clsData
 
 Public Class Trx_Automation_XBRLItem
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
 #Region " Variable "
 

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_CFTranDescExtend_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -25,21 +25,21 @@ Partial Class Trx_CFTranDescExtend_Batch
         Me.components = New System.ComponentModel.Container
         Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle
         Me.lblBatch = New System.Windows.Forms.Label
-        Me.cboBatch = New DrateTix.DralaNor_LookUp
+        Me.cboBatch = New DrateTix.FMerge_LookUp
         Me.ChkAll = New System.Windows.Forms.CheckBox
         Me.lblDetailLine = New System.Windows.Forms.Label
         Me.chkShowAll = New System.Windows.Forms.CheckBox
         Me.lblDetail = New System.Windows.Forms.Label
-        Me.dgvDetails = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
-        Me.cboTransactionDesc = New DrateTix.DralaNor_LookUp
+        Me.dgvDetails = New DrateTix.FMerge_DataGridViewEntry(Me.components)
+        Me.cboTransactionDesc = New DrateTix.FMerge_LookUp
         Me.lblDescription = New System.Windows.Forms.Label
-        Me.cboHeader = New DrateTix.DralaNor_LookUp
+        Me.cboHeader = New DrateTix.FMerge_LookUp
         Me.lblHeaderCode = New System.Windows.Forms.Label
-        Me.dgvSubCategory = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.dgvSubCategory = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.lblSubCategory = New System.Windows.Forms.Label
         Me.lblNote = New System.Windows.Forms.Label
         Me.lblSourceGroupFile = New System.Windows.Forms.Label
-        Me.cboSourceGroupFile = New DrateTix.DralaNor_LookUp
+        Me.cboSourceGroupFile = New DrateTix.FMerge_LookUp
         Me.tabInfomation.SuspendLayout()
         Me.tabpSummary.SuspendLayout()
         Me.tabpDetails.SuspendLayout()
@@ -133,7 +133,7 @@ Partial Class Trx_CFTranDescExtend_Batch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.DralaNor_LookUp.intDataType.Char
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -142,7 +142,7 @@ Partial Class Trx_CFTranDescExtend_Batch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.ActiveOnly
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -230,7 +230,7 @@ Partial Class Trx_CFTranDescExtend_Batch
         Me.cboTransactionDesc.assemblyName = "ObreRix"
         Me.cboTransactionDesc.BackColor = System.Drawing.Color.Transparent
         Me.cboTransactionDesc.ConnectionString = Nothing
-        Me.cboTransactionDesc.DataType = DrateTix.DralaNor_LookUp.intDataType.Char
+        Me.cboTransactionDesc.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTransactionDesc.DecimalPoint = 0
         Me.cboTransactionDesc.IncludeField = Nothing
         Me.cboTransactionDesc.IncludeID = False
@@ -239,7 +239,7 @@ Partial Class Trx_CFTranDescExtend_Batch
         Me.cboTransactionDesc.MaxLength = Nothing
         Me.cboTransactionDesc.Name = "cboTransactionDesc"
         Me.cboTransactionDesc.OrderBy = Nothing
-        Me.cboTransactionDesc.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.ActiveOnly
+        Me.cboTransactionDesc.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTransactionDesc.ReturnValue = Nothing
         Me.cboTransactionDesc.RowsPerPage = 0
         Me.cboTransactionDesc.SetQuerry = Nothing
@@ -267,7 +267,7 @@ Partial Class Trx_CFTranDescExtend_Batch
         Me.cboHeader.assemblyName = ""
         Me.cboHeader.BackColor = System.Drawing.Color.Transparent
         Me.cboHeader.ConnectionString = Nothing
-        Me.cboHeader.DataType = DrateTix.DralaNor_LookUp.intDataType.Char
+        Me.cboHeader.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboHeader.DecimalPoint = 0
         Me.cboHeader.Enabled = False
         Me.cboHeader.IncludeField = Nothing
@@ -277,7 +277,7 @@ Partial Class Trx_CFTranDescExtend_Batch
         Me.cboHeader.MaxLength = Nothing
         Me.cboHeader.Name = "cboHeader"
         Me.cboHeader.OrderBy = Nothing
-        Me.cboHeader.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.ActiveOnly
+        Me.cboHeader.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboHeader.ReturnValue = Nothing
         Me.cboHeader.RowsPerPage = 0
         Me.cboHeader.SetQuerry = Nothing
@@ -352,7 +352,7 @@ Partial Class Trx_CFTranDescExtend_Batch
         Me.cboSourceGroupFile.assemblyName = Nothing
         Me.cboSourceGroupFile.BackColor = System.Drawing.Color.Transparent
         Me.cboSourceGroupFile.ConnectionString = Nothing
-        Me.cboSourceGroupFile.DataType = DrateTix.DralaNor_LookUp.intDataType.Char
+        Me.cboSourceGroupFile.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboSourceGroupFile.DecimalPoint = 0
         Me.cboSourceGroupFile.IncludeField = Nothing
         Me.cboSourceGroupFile.IncludeID = False
@@ -361,7 +361,7 @@ Partial Class Trx_CFTranDescExtend_Batch
         Me.cboSourceGroupFile.MaxLength = Nothing
         Me.cboSourceGroupFile.Name = "cboSourceGroupFile"
         Me.cboSourceGroupFile.OrderBy = Nothing
-        Me.cboSourceGroupFile.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.ActiveOnly
+        Me.cboSourceGroupFile.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSourceGroupFile.ReturnValue = Nothing
         Me.cboSourceGroupFile.RowsPerPage = 0
         Me.cboSourceGroupFile.SetQuerry = Nothing
@@ -389,19 +389,19 @@ Partial Class Trx_CFTranDescExtend_Batch
 
     End Sub
     Friend WithEvents lblBatch As System.Windows.Forms.Label
-    Friend WithEvents cboBatch As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboBatch As DrateTix.FMerge_LookUp
     Friend WithEvents ChkAll As System.Windows.Forms.CheckBox
     Friend WithEvents lblDetailLine As System.Windows.Forms.Label
     Friend WithEvents chkShowAll As System.Windows.Forms.CheckBox
     Friend WithEvents lblDetail As System.Windows.Forms.Label
-    Friend WithEvents dgvDetails As DrateTix.DralaNor_DataGridViewEntry
-    Friend WithEvents cboTransactionDesc As DrateTix.DralaNor_LookUp
+    Friend WithEvents dgvDetails As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents cboTransactionDesc As DrateTix.FMerge_LookUp
     Friend WithEvents lblDescription As System.Windows.Forms.Label
-    Friend WithEvents cboHeader As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboHeader As DrateTix.FMerge_LookUp
     Friend WithEvents lblHeaderCode As System.Windows.Forms.Label
-    Friend WithEvents dgvSubCategory As DrateTix.DralaNor_DataGridViewEntry
+    Friend WithEvents dgvSubCategory As DrateTix.FMerge_DataGridViewEntry
     Friend WithEvents lblSubCategory As System.Windows.Forms.Label
     Public WithEvents lblNote As System.Windows.Forms.Label
     Friend WithEvents lblSourceGroupFile As System.Windows.Forms.Label
-    Friend WithEvents cboSourceGroupFile As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboSourceGroupFile As DrateTix.FMerge_LookUp
 End Class

@@ -144,7 +144,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.[Char]
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -153,7 +153,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELECT_TRN
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -241,7 +241,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboSubCategory.assemblyName = "ObreRix"
         Me.cboSubCategory.BackColor = System.Drawing.Color.Transparent
         Me.cboSubCategory.ConnectionString = Nothing
-        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.[Char]
+        Me.cboSubCategory.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboSubCategory.DecimalPoint = 0
         Me.cboSubCategory.Enabled = False
         Me.cboSubCategory.IncludeField = Nothing
@@ -251,7 +251,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboSubCategory.MaxLength = Nothing
         Me.cboSubCategory.Name = "cboSubCategory"
         Me.cboSubCategory.OrderBy = Nothing
-        Me.cboSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELECT_TRN
+        Me.cboSubCategory.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSubCategory.ReturnValue = Nothing
         Me.cboSubCategory.RowsPerPage = 0
         Me.cboSubCategory.SetQuerry = Nothing
@@ -269,7 +269,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboTypeOfAccount.assemblyName = Nothing
         Me.cboTypeOfAccount.BackColor = System.Drawing.Color.Transparent
         Me.cboTypeOfAccount.ConnectionString = Nothing
-        Me.cboTypeOfAccount.DataType = DrateTix.FMerge_LookUp.intDataType.[Char]
+        Me.cboTypeOfAccount.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboTypeOfAccount.DecimalPoint = 0
         Me.cboTypeOfAccount.Enabled = False
         Me.cboTypeOfAccount.IncludeField = Nothing
@@ -279,7 +279,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboTypeOfAccount.MaxLength = Nothing
         Me.cboTypeOfAccount.Name = "cboTypeOfAccount"
         Me.cboTypeOfAccount.OrderBy = Nothing
-        Me.cboTypeOfAccount.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELECT_TRN
+        Me.cboTypeOfAccount.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTypeOfAccount.ReturnValue = Nothing
         Me.cboTypeOfAccount.RowsPerPage = 0
         Me.cboTypeOfAccount.SetQuerry = Nothing
@@ -317,7 +317,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboLevel2AccountCode.assemblyName = Nothing
         Me.cboLevel2AccountCode.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel2AccountCode.ConnectionString = Nothing
-        Me.cboLevel2AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.[Char]
+        Me.cboLevel2AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboLevel2AccountCode.DecimalPoint = 0
         Me.cboLevel2AccountCode.Enabled = False
         Me.cboLevel2AccountCode.IncludeField = Nothing
@@ -327,7 +327,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboLevel2AccountCode.MaxLength = Nothing
         Me.cboLevel2AccountCode.Name = "cboLevel2AccountCode"
         Me.cboLevel2AccountCode.OrderBy = Nothing
-        Me.cboLevel2AccountCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELECT_TRN
+        Me.cboLevel2AccountCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel2AccountCode.ReturnValue = Nothing
         Me.cboLevel2AccountCode.RowsPerPage = 0
         Me.cboLevel2AccountCode.SetQuerry = Nothing
@@ -354,7 +354,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboLevel3AccountCode.assemblyName = "ObreRix"
         Me.cboLevel3AccountCode.BackColor = System.Drawing.Color.Transparent
         Me.cboLevel3AccountCode.ConnectionString = Nothing
-        Me.cboLevel3AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.[Char]
+        Me.cboLevel3AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboLevel3AccountCode.DecimalPoint = 0
         Me.cboLevel3AccountCode.Enabled = False
         Me.cboLevel3AccountCode.IncludeField = Nothing
@@ -364,7 +364,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboLevel3AccountCode.MaxLength = Nothing
         Me.cboLevel3AccountCode.Name = "cboLevel3AccountCode"
         Me.cboLevel3AccountCode.OrderBy = Nothing
-        Me.cboLevel3AccountCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELECT_TRN
+        Me.cboLevel3AccountCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboLevel3AccountCode.ReturnValue = Nothing
         Me.cboLevel3AccountCode.RowsPerPage = 0
         Me.cboLevel3AccountCode.SetQuerry = Nothing
@@ -392,7 +392,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboL4AccountCode.assemblyName = Nothing
         Me.cboL4AccountCode.BackColor = System.Drawing.Color.Transparent
         Me.cboL4AccountCode.ConnectionString = Nothing
-        Me.cboL4AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.[Char]
+        Me.cboL4AccountCode.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboL4AccountCode.DecimalPoint = 0
         Me.cboL4AccountCode.IncludeField = Nothing
         Me.cboL4AccountCode.IncludeID = False
@@ -401,7 +401,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboL4AccountCode.MaxLength = Nothing
         Me.cboL4AccountCode.Name = "cboL4AccountCode"
         Me.cboL4AccountCode.OrderBy = Nothing
-        Me.cboL4AccountCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELECT_TRN
+        Me.cboL4AccountCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboL4AccountCode.ReturnValue = Nothing
         Me.cboL4AccountCode.RowsPerPage = 0
         Me.cboL4AccountCode.SetQuerry = Nothing
@@ -439,7 +439,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboSourceGroupFile.assemblyName = Nothing
         Me.cboSourceGroupFile.BackColor = System.Drawing.Color.Transparent
         Me.cboSourceGroupFile.ConnectionString = Nothing
-        Me.cboSourceGroupFile.DataType = DrateTix.FMerge_LookUp.intDataType.[Char]
+        Me.cboSourceGroupFile.DataType = DrateTix.FMerge_LookUp.intDataType.[String]
         Me.cboSourceGroupFile.DecimalPoint = 0
         Me.cboSourceGroupFile.IncludeField = Nothing
         Me.cboSourceGroupFile.IncludeID = False
@@ -448,7 +448,7 @@ Partial Class Trx_COAExtend_Batch
         Me.cboSourceGroupFile.MaxLength = Nothing
         Me.cboSourceGroupFile.Name = "cboSourceGroupFile"
         Me.cboSourceGroupFile.OrderBy = Nothing
-        Me.cboSourceGroupFile.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SELECT_TRN
+        Me.cboSourceGroupFile.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboSourceGroupFile.ReturnValue = Nothing
         Me.cboSourceGroupFile.RowsPerPage = 0
         Me.cboSourceGroupFile.SetQuerry = Nothing

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_COAMapExtend_Batch
-    Inherits RalviRel.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -154,7 +154,7 @@ Partial Class Trx_COAMapExtend_Batch
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.C
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Location = New System.Drawing.Point(159, 77)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True
@@ -250,7 +250,7 @@ Partial Class Trx_COAMapExtend_Batch
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.C
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -259,7 +259,7 @@ Partial Class Trx_COAMapExtend_Batch
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Other
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -301,7 +301,7 @@ Partial Class Trx_COAMapExtend_Batch
         Me.cboTargetGroupFile.assemblyName = ""
         Me.cboTargetGroupFile.BackColor = System.Drawing.Color.Transparent
         Me.cboTargetGroupFile.ConnectionString = Nothing
-        Me.cboTargetGroupFile.DataType = DrateTix.FMerge_LookUp.intDataType.C
+        Me.cboTargetGroupFile.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTargetGroupFile.DecimalPoint = 0
         Me.cboTargetGroupFile.IncludeField = Nothing
         Me.cboTargetGroupFile.IncludeID = False
@@ -310,7 +310,7 @@ Partial Class Trx_COAMapExtend_Batch
         Me.cboTargetGroupFile.MaxLength = Nothing
         Me.cboTargetGroupFile.Name = "cboTargetGroupFile"
         Me.cboTargetGroupFile.OrderBy = Nothing
-        Me.cboTargetGroupFile.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Other
+        Me.cboTargetGroupFile.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTargetGroupFile.ReturnValue = Nothing
         Me.cboTargetGroupFile.RowsPerPage = 0
         Me.cboTargetGroupFile.SetQuerry = Nothing
@@ -327,7 +327,7 @@ Partial Class Trx_COAMapExtend_Batch
         Me.cboYear.assemblyName = ""
         Me.cboYear.BackColor = System.Drawing.Color.Transparent
         Me.cboYear.ConnectionString = Nothing
-        Me.cboYear.DataType = DrateTix.FMerge_LookUp.intDataType.C
+        Me.cboYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboYear.DecimalPoint = 0
         Me.cboYear.Enabled = False
         Me.cboYear.IncludeField = Nothing
@@ -337,7 +337,7 @@ Partial Class Trx_COAMapExtend_Batch
         Me.cboYear.MaxLength = Nothing
         Me.cboYear.Name = "cboYear"
         Me.cboYear.OrderBy = Nothing
-        Me.cboYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Other
+        Me.cboYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboYear.ReturnValue = Nothing
         Me.cboYear.RowsPerPage = 0
         Me.cboYear.SetQuerry = Nothing
@@ -364,7 +364,7 @@ Partial Class Trx_COAMapExtend_Batch
         Me.cboPeriod.assemblyName = ""
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.C
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.Enabled = False
         Me.cboPeriod.IncludeField = Nothing
@@ -374,7 +374,7 @@ Partial Class Trx_COAMapExtend_Batch
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Other
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -401,7 +401,7 @@ Partial Class Trx_COAMapExtend_Batch
         Me.cboEntityType.assemblyName = Nothing
         Me.cboEntityType.BackColor = System.Drawing.Color.Transparent
         Me.cboEntityType.ConnectionString = Nothing
-        Me.cboEntityType.DataType = DrateTix.FMerge_LookUp.intDataType.C
+        Me.cboEntityType.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntityType.DecimalPoint = 0
         Me.cboEntityType.IncludeField = Nothing
         Me.cboEntityType.IncludeID = False
@@ -410,7 +410,7 @@ Partial Class Trx_COAMapExtend_Batch
         Me.cboEntityType.MaxLength = Nothing
         Me.cboEntityType.Name = "cboEntityType"
         Me.cboEntityType.OrderBy = Nothing
-        Me.cboEntityType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Other
+        Me.cboEntityType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntityType.ReturnValue = Nothing
         Me.cboEntityType.RowsPerPage = 0
         Me.cboEntityType.SetQuerry = Nothing

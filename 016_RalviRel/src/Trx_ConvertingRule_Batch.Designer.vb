@@ -110,7 +110,7 @@ Partial Class Trx_ConvertingRule_Batch
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -228,7 +228,7 @@ Partial Class Trx_ConvertingRule_Batch
         Me.cboBatch.assemblyName = ""
         Me.cboBatch.BackColor = System.Drawing.Color.Transparent
         Me.cboBatch.ConnectionString = Nothing
-        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboBatch.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBatch.DecimalPoint = 0
         Me.cboBatch.IncludeField = Nothing
         Me.cboBatch.IncludeID = False
@@ -237,7 +237,7 @@ Partial Class Trx_ConvertingRule_Batch
         Me.cboBatch.MaxLength = Nothing
         Me.cboBatch.Name = "cboBatch"
         Me.cboBatch.OrderBy = Nothing
-        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboBatch.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBatch.ReturnValue = Nothing
         Me.cboBatch.RowsPerPage = 0
         Me.cboBatch.SetQuerry = Nothing
@@ -249,7 +249,7 @@ Partial Class Trx_ConvertingRule_Batch
         'txtDefaultLocation
         '
         Me.txtDefaultLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtDefaultLocation.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDefaultLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDefaultLocation.Location = New System.Drawing.Point(149, 97)
         Me.txtDefaultLocation.Name = "txtDefaultLocation"
         Me.txtDefaultLocation.ReadOnly = True

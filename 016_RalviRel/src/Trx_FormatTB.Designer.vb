@@ -206,8 +206,8 @@ Partial Class Trx_FormatTB
         '
         'txtMaxThres
         '
-        Me.txtMaxThres.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtMaxThres.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMaxThres.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtMaxThres.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMaxThres.DecimalPoint = 2
         Me.txtMaxThres.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtMaxThres.Location = New System.Drawing.Point(726, 151)
@@ -219,8 +219,8 @@ Partial Class Trx_FormatTB
         '
         'txtMinThres
         '
-        Me.txtMinThres.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NonAllowNegative
-        Me.txtMinThres.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.txtMinThres.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtMinThres.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtMinThres.DecimalPoint = 2
         Me.txtMinThres.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtMinThres.Location = New System.Drawing.Point(726, 127)
@@ -301,7 +301,7 @@ Partial Class Trx_FormatTB
         '
         'txtPrefix
         '
-        Me.txtPrefix.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtPrefix.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPrefix.Location = New System.Drawing.Point(125, 173)
         Me.txtPrefix.MaxLength = 20
         Me.txtPrefix.Name = "txtPrefix"
@@ -327,7 +327,7 @@ Partial Class Trx_FormatTB
         Me.cboDescription.assemblyName = Nothing
         Me.cboDescription.BackColor = System.Drawing.Color.Transparent
         Me.cboDescription.ConnectionString = Nothing
-        Me.cboDescription.DataType = DrateTix.FMerge_LookUp.intDataType.ByText
+        Me.cboDescription.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDescription.DecimalPoint = CType(0, Byte)
         Me.cboDescription.IncludeField = Nothing
         Me.cboDescription.IncludeID = False
@@ -336,7 +336,7 @@ Partial Class Trx_FormatTB
         Me.cboDescription.MaxLength = Nothing
         Me.cboDescription.Name = "cboDescription"
         Me.cboDescription.OrderBy = Nothing
-        Me.cboDescription.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.USP
+        Me.cboDescription.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboDescription.ReturnValue = Nothing
         Me.cboDescription.RowsPerPage = CType(0, Short)
         Me.cboDescription.SetQuerry = Nothing
@@ -389,7 +389,7 @@ Partial Class Trx_FormatTB
         'txtExportLocation
         '
         Me.txtExportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExportLocation.Location = New System.Drawing.Point(124, 80)
         Me.txtExportLocation.Name = "txtExportLocation"
         Me.txtExportLocation.ReadOnly = True
@@ -407,7 +407,7 @@ Partial Class Trx_FormatTB
         '
         'txtStartRow
         '
-        Me.txtStartRow.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
+        Me.txtStartRow.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.txtStartRow.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtStartRow.DecimalPoint = 0
         Me.txtStartRow.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -444,7 +444,7 @@ Partial Class Trx_FormatTB
         '
         'txtCr
         '
-        Me.txtCr.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtCr.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCr.Location = New System.Drawing.Point(462, 150)
         Me.txtCr.MaxLength = 1
         Me.txtCr.Name = "txtCr"
@@ -464,7 +464,7 @@ Partial Class Trx_FormatTB
         '
         'txtDr
         '
-        Me.txtDr.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDr.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDr.Location = New System.Drawing.Point(355, 150)
         Me.txtDr.MaxLength = 1
         Me.txtDr.Name = "txtDr"
@@ -484,7 +484,7 @@ Partial Class Trx_FormatTB
         '
         'txtDesc
         '
-        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDesc.Location = New System.Drawing.Point(252, 149)
         Me.txtDesc.MaxLength = 1
         Me.txtDesc.Name = "txtDesc"
@@ -561,7 +561,7 @@ Partial Class Trx_FormatTB
         '
         'txtAccCode
         '
-        Me.txtAccCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtAccCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAccCode.Location = New System.Drawing.Point(125, 149)
         Me.txtAccCode.MaxLength = 1
         Me.txtAccCode.Name = "txtAccCode"
@@ -602,7 +602,7 @@ Partial Class Trx_FormatTB
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Location = New System.Drawing.Point(124, 55)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True

@@ -3,7 +3,7 @@ Imports System.Environment
 Imports FMergeBusiness
 
 Public Class Trx_ImpExp_AdvInterCo_Asso_TELNODOR
-    Inherits RalviRel.bsFormSingle
+    Inherits DrateTix.bsFormSingle
     Private pclsImpExpAdvInterCoTELNODOR As New clsImpExpAdvInterCoTELNODOR
     Private objError As New ErrorProvider
     Private blnImport As Boolean

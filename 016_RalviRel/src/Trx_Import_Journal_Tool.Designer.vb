@@ -24,29 +24,29 @@ Partial Class Trx_Import_Journal_Tool
     Private Sub InitializeComponent()
         Me.btnBrowse = New System.Windows.Forms.Button
         Me.ProgressBar = New System.Windows.Forms.ProgressBar
-        Me.txtDefaultLoc = New DrateTix.DralaNor_TextBox
+        Me.txtDefaultLoc = New DrateTix.FMerge_TextBox
         Me.lblLocation = New System.Windows.Forms.Label
         Me.rbtnExport = New System.Windows.Forms.RadioButton
         Me.rbtnImport = New System.Windows.Forms.RadioButton
-        Me.txtFileName = New DrateTix.DralaNor_TextBox
+        Me.txtFileName = New DrateTix.FMerge_TextBox
         Me.chkDefaultName = New System.Windows.Forms.CheckBox
         Me.lblFileName = New System.Windows.Forms.Label
         Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog
         Me.chkWithRecord = New System.Windows.Forms.CheckBox
         Me.lblToTo = New System.Windows.Forms.Label
         Me.lblFromTo = New System.Windows.Forms.Label
-        Me.cboToPeriod = New DrateTix.DralaNor_LookUp
+        Me.cboToPeriod = New DrateTix.FMerge_LookUp
         Me.lblToPeriod = New System.Windows.Forms.Label
-        Me.cboFromPeriod = New DrateTix.DralaNor_LookUp
+        Me.cboFromPeriod = New DrateTix.FMerge_LookUp
         Me.lblFromPeriod = New System.Windows.Forms.Label
-        Me.cboToYear = New DrateTix.DralaNor_LookUp
+        Me.cboToYear = New DrateTix.FMerge_LookUp
         Me.lblToYear = New System.Windows.Forms.Label
-        Me.cboFromYear = New DrateTix.DralaNor_LookUp
+        Me.cboFromYear = New DrateTix.FMerge_LookUp
         Me.lblFromYear = New System.Windows.Forms.Label
         Me.chkOverwrite = New System.Windows.Forms.CheckBox
-        Me.cboPeriod = New DrateTix.DralaNor_LookUp
+        Me.cboPeriod = New DrateTix.FMerge_LookUp
         Me.lbldate = New System.Windows.Forms.Label
-        Me.dtpDate = New DralaNorControl.DralaNor_DatePicker
+        Me.dtpDate = New DralaNorControl.FMerge_DatePicker
         Me.lblPeriod = New System.Windows.Forms.Label
         Me.pnlCheckBox = New System.Windows.Forms.Panel
         Me.btnSetDefaultDir = New System.Windows.Forms.Button
@@ -131,7 +131,7 @@ Partial Class Trx_Import_Journal_Tool
         'txtDefaultLoc
         '
         Me.txtDefaultLoc.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtDefaultLoc.DataType = DrateTix.DralaNor_TextBox.intDataType.dtString
+        Me.txtDefaultLoc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDefaultLoc.Enabled = False
         Me.txtDefaultLoc.Location = New System.Drawing.Point(132, 62)
         Me.txtDefaultLoc.Name = "txtDefaultLoc"
@@ -174,7 +174,7 @@ Partial Class Trx_Import_Journal_Tool
         '
         'txtFileName
         '
-        Me.txtFileName.DataType = DrateTix.DralaNor_TextBox.intDataType.dtString
+        Me.txtFileName.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtFileName.Location = New System.Drawing.Point(132, 88)
         Me.txtFileName.Name = "txtFileName"
         Me.txtFileName.Size = New System.Drawing.Size(326, 20)
@@ -250,7 +250,7 @@ Partial Class Trx_Import_Journal_Tool
         Me.cboToPeriod.assemblyName = Nothing
         Me.cboToPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboToPeriod.ConnectionString = Nothing
-        Me.cboToPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.dtString
+        Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToPeriod.DecimalPoint = 0
         Me.cboToPeriod.IncludeField = Nothing
         Me.cboToPeriod.IncludeID = False
@@ -259,7 +259,7 @@ Partial Class Trx_Import_Journal_Tool
         Me.cboToPeriod.MaxLength = Nothing
         Me.cboToPeriod.Name = "cboToPeriod"
         Me.cboToPeriod.OrderBy = Nothing
-        Me.cboToPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.ComboDB
+        Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToPeriod.ReturnValue = Nothing
         Me.cboToPeriod.RowsPerPage = 0
         Me.cboToPeriod.SetQuerry = Nothing
@@ -287,7 +287,7 @@ Partial Class Trx_Import_Journal_Tool
         Me.cboFromPeriod.assemblyName = Nothing
         Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboFromPeriod.ConnectionString = Nothing
-        Me.cboFromPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.dtString
+        Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromPeriod.DecimalPoint = 0
         Me.cboFromPeriod.IncludeField = Nothing
         Me.cboFromPeriod.IncludeID = False
@@ -296,7 +296,7 @@ Partial Class Trx_Import_Journal_Tool
         Me.cboFromPeriod.MaxLength = Nothing
         Me.cboFromPeriod.Name = "cboFromPeriod"
         Me.cboFromPeriod.OrderBy = Nothing
-        Me.cboFromPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.ComboDB
+        Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromPeriod.ReturnValue = Nothing
         Me.cboFromPeriod.RowsPerPage = 0
         Me.cboFromPeriod.SetQuerry = Nothing
@@ -324,7 +324,7 @@ Partial Class Trx_Import_Journal_Tool
         Me.cboToYear.assemblyName = Nothing
         Me.cboToYear.BackColor = System.Drawing.Color.Transparent
         Me.cboToYear.ConnectionString = Nothing
-        Me.cboToYear.DataType = DrateTix.DralaNor_LookUp.intDataType.dtString
+        Me.cboToYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboToYear.DecimalPoint = 0
         Me.cboToYear.IncludeField = Nothing
         Me.cboToYear.IncludeID = False
@@ -333,7 +333,7 @@ Partial Class Trx_Import_Journal_Tool
         Me.cboToYear.MaxLength = Nothing
         Me.cboToYear.Name = "cboToYear"
         Me.cboToYear.OrderBy = Nothing
-        Me.cboToYear.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.ComboDB
+        Me.cboToYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboToYear.ReturnValue = Nothing
         Me.cboToYear.RowsPerPage = 0
         Me.cboToYear.SetQuerry = Nothing
@@ -361,7 +361,7 @@ Partial Class Trx_Import_Journal_Tool
         Me.cboFromYear.assemblyName = Nothing
         Me.cboFromYear.BackColor = System.Drawing.Color.Transparent
         Me.cboFromYear.ConnectionString = Nothing
-        Me.cboFromYear.DataType = DrateTix.DralaNor_LookUp.intDataType.dtString
+        Me.cboFromYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFromYear.DecimalPoint = 0
         Me.cboFromYear.IncludeField = Nothing
         Me.cboFromYear.IncludeID = False
@@ -370,7 +370,7 @@ Partial Class Trx_Import_Journal_Tool
         Me.cboFromYear.MaxLength = Nothing
         Me.cboFromYear.Name = "cboFromYear"
         Me.cboFromYear.OrderBy = Nothing
-        Me.cboFromYear.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.ComboDB
+        Me.cboFromYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFromYear.ReturnValue = Nothing
         Me.cboFromYear.RowsPerPage = 0
         Me.cboFromYear.SetQuerry = Nothing
@@ -410,7 +410,7 @@ Partial Class Trx_Import_Journal_Tool
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.DralaNor_LookUp.intDataType.dtString
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -419,7 +419,7 @@ Partial Class Trx_Import_Journal_Tool
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.ComboXML
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -496,30 +496,30 @@ Partial Class Trx_Import_Journal_Tool
     End Sub
     Friend WithEvents btnBrowse As System.Windows.Forms.Button
     Friend WithEvents ProgressBar As System.Windows.Forms.ProgressBar
-    Friend WithEvents txtDefaultLoc As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtDefaultLoc As DrateTix.FMerge_TextBox
     Friend WithEvents lblLocation As System.Windows.Forms.Label
     Friend WithEvents rbtnExport As System.Windows.Forms.RadioButton
     Friend WithEvents rbtnImport As System.Windows.Forms.RadioButton
-    Friend WithEvents txtFileName As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtFileName As DrateTix.FMerge_TextBox
     Friend WithEvents chkDefaultName As System.Windows.Forms.CheckBox
     Friend WithEvents lblFileName As System.Windows.Forms.Label
     Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
     Friend WithEvents chkWithRecord As System.Windows.Forms.CheckBox
     Public WithEvents lblToTo As System.Windows.Forms.Label
     Public WithEvents lblFromTo As System.Windows.Forms.Label
-    Friend WithEvents cboToPeriod As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboToPeriod As DrateTix.FMerge_LookUp
     Public WithEvents lblToPeriod As System.Windows.Forms.Label
-    Friend WithEvents cboFromPeriod As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboFromPeriod As DrateTix.FMerge_LookUp
     Public WithEvents lblFromPeriod As System.Windows.Forms.Label
-    Friend WithEvents cboToYear As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboToYear As DrateTix.FMerge_LookUp
     Public WithEvents lblToYear As System.Windows.Forms.Label
-    Friend WithEvents cboFromYear As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboFromYear As DrateTix.FMerge_LookUp
     Public WithEvents lblFromYear As System.Windows.Forms.Label
     Friend WithEvents pnlCheckBox As System.Windows.Forms.Panel
     Friend WithEvents lblPeriod As System.Windows.Forms.Label
-    Friend WithEvents dtpDate As DralaNorControl.DralaNor_DatePicker
+    Friend WithEvents dtpDate As DralaNorControl.FMerge_DatePicker
     Friend WithEvents lbldate As System.Windows.Forms.Label
-    Friend WithEvents cboPeriod As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
     Public WithEvents chkOverwrite As System.Windows.Forms.CheckBox
     Friend WithEvents btnSetDefaultDir As System.Windows.Forms.Button
 End Class

@@ -62,7 +62,7 @@ Public Class Trx_Import_Journal_Tool
         Call cboYear_DataCompleteBinding(cboToYear)
     End Sub
 
-    Private Sub cboYear_DataCompleteBinding(ByRef cboYearLookUp As DrateTix.DralaNor_LookUp)
+    Private Sub cboYear_DataCompleteBinding(ByRef cboYearLookUp As DrateTix.FMerge_LookUp)
         With cboYearLookUp.frmLookUpDGV.dgvLookUp
             .Columns.Item("Fin_Year_Code").Visible = False
             .Columns.Item("StartDate").Visible = False
@@ -78,7 +78,7 @@ Public Class Trx_Import_Journal_Tool
     Private Sub cboToYear_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboToYear.TextChanged
         Call cboYearTextChangedDetail(cboToYear, cboToPeriod, False)
     End Sub
-    Private Sub cboYearTextChangedDetail(ByRef cboYearLookUp As DrateTix.DralaNor_LookUp, ByRef cboPeriodLookUp As DrateTix.DralaNor_LookUp, ByRef bIsFrom As Boolean)
+    Private Sub cboYearTextChangedDetail(ByRef cboYearLookUp As DrateTix.FMerge_LookUp, ByRef cboPeriodLookUp As DrateTix.FMerge_LookUp, ByRef bIsFrom As Boolean)
         Dim e As Exception
         ' Any failure while rebuilding the period list is caught and discarded, so typing in a
         ' year box never raises from TextChanged.
@@ -94,7 +94,7 @@ Public Class Trx_Import_Journal_Tool
     Private Sub cboToPeriod_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboToPeriod.DataCompleteBinding
         Call cboPeriodLookUp_DataCompleteBinding(cboToPeriod)
     End Sub
-    Private Sub cboPeriodLookUp_DataCompleteBinding(ByRef cboPeriodLookUp As DrateTix.DralaNor_LookUp)
+    Private Sub cboPeriodLookUp_DataCompleteBinding(ByRef cboPeriodLookUp As DrateTix.FMerge_LookUp)
         With cboPeriodLookUp.frmLookUpDGV.dgvLookUp
             ' The same handler serves lookups returning year, quarter or period. Each branch hides
             ' columns that must exist in that result. An unmatched ReturnValue leaves the grid as

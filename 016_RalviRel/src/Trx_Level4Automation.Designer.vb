@@ -26,14 +26,14 @@ Partial Class Trx_Level4Automation
         Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog
         Me.BlendPanel1 = New VbPowerPack.BlendPanel
         Me.cboAccCodeInterval = New System.Windows.Forms.ComboBox
-        Me.dgExcel = New DrateTix.DralaNor_DataGridViewEntry(Me.components)
+        Me.dgExcel = New DrateTix.FMerge_DataGridViewEntry(Me.components)
         Me.Label1 = New System.Windows.Forms.Label
         Me.chkShowE = New System.Windows.Forms.CheckBox
         Me.chkOverWrite = New System.Windows.Forms.CheckBox
-        Me.txtL4Range = New DrateTix.DralaNor_NumberBox
+        Me.txtL4Range = New DrateTix.FMerge_NumberBox
         Me.Label2 = New System.Windows.Forms.Label
         Me.chkShowAll = New System.Windows.Forms.CheckBox
-        Me.cboFilterEntity = New DrateTix.DralaNor_LookUp
+        Me.cboFilterEntity = New DrateTix.FMerge_LookUp
         Me.Label4 = New System.Windows.Forms.Label
         Me.Label5 = New System.Windows.Forms.Label
         Me.Panel1 = New System.Windows.Forms.Panel
@@ -42,12 +42,12 @@ Partial Class Trx_Level4Automation
         Me.rdnImport = New System.Windows.Forms.RadioButton
         Me.chkImportExsiting = New System.Windows.Forms.CheckBox
         Me.btnBrowseExport = New System.Windows.Forms.Button
-        Me.txtExportLocation = New DrateTix.DralaNor_TextBox
+        Me.txtExportLocation = New DrateTix.FMerge_TextBox
         Me.BtnLoad = New System.Windows.Forms.Button
-        Me.tlbBsForm = New DrateTix.DralaNor_Toolbar
+        Me.tlbBsForm = New DrateTix.FMerge_Toolbar
         Me.Label3 = New System.Windows.Forms.Label
         Me.btnBrowseImport = New System.Windows.Forms.Button
-        Me.txtImportLocation = New DrateTix.DralaNor_TextBox
+        Me.txtImportLocation = New DrateTix.FMerge_TextBox
         Me.ShapeContainer1 = New Microsoft.VisualBasic.PowerPacks.ShapeContainer
         CType(Me.ErrorProvider, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.BlendPanel1.SuspendLayout()
@@ -155,8 +155,8 @@ Partial Class Trx_Level4Automation
         '
         'txtL4Range
         '
-        Me.txtL4Range.AllowNegative = DrateTix.DralaNor_NumberBox.intNegative.No
-        Me.txtL4Range.DataType = DrateTix.DralaNor_NumberBox.intDataType.Numeric
+        Me.txtL4Range.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtL4Range.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtL4Range.DecimalPoint = 0
         Me.txtL4Range.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtL4Range.Location = New System.Drawing.Point(757, 142)
@@ -203,7 +203,7 @@ Partial Class Trx_Level4Automation
         Me.cboFilterEntity.assemblyName = "ObreRix"
         Me.cboFilterEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboFilterEntity.ConnectionString = Nothing
-        Me.cboFilterEntity.DataType = DrateTix.DralaNor_LookUp.intDataType.Numeric
+        Me.cboFilterEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFilterEntity.DecimalPoint = 0
         Me.cboFilterEntity.IncludeField = Nothing
         Me.cboFilterEntity.IncludeID = False
@@ -211,7 +211,7 @@ Partial Class Trx_Level4Automation
         Me.cboFilterEntity.MaxLength = Nothing
         Me.cboFilterEntity.Name = "cboFilterEntity"
         Me.cboFilterEntity.OrderBy = Nothing
-        Me.cboFilterEntity.QuerryType = DrateTix.DralaNor_LookUp.intQuerryType.TextSearch
+        Me.cboFilterEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFilterEntity.ReturnValue = Nothing
         Me.cboFilterEntity.RowsPerPage = 0
         Me.cboFilterEntity.SetQuerry = Nothing
@@ -320,7 +320,7 @@ Partial Class Trx_Level4Automation
         'txtExportLocation
         '
         Me.txtExportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtExportLocation.DataType = DrateTix.DralaNor_TextBox.intDataType.Alpha
+        Me.txtExportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtExportLocation.Location = New System.Drawing.Point(118, 54)
         Me.txtExportLocation.Name = "txtExportLocation"
         Me.txtExportLocation.ReadOnly = True
@@ -394,7 +394,7 @@ Partial Class Trx_Level4Automation
         'txtImportLocation
         '
         Me.txtImportLocation.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.txtImportLocation.DataType = DrateTix.DralaNor_TextBox.intDataType.Alpha
+        Me.txtImportLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtImportLocation.Location = New System.Drawing.Point(118, 54)
         Me.txtImportLocation.Name = "txtImportLocation"
         Me.txtImportLocation.ReadOnly = True
@@ -433,23 +433,23 @@ Partial Class Trx_Level4Automation
 
     End Sub
     Friend WithEvents BlendPanel1 As VbPowerPack.BlendPanel
-    Friend WithEvents txtL4Range As DrateTix.DralaNor_NumberBox
+    Friend WithEvents txtL4Range As DrateTix.FMerge_NumberBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents chkShowAll As System.Windows.Forms.CheckBox
-    Friend WithEvents cboFilterEntity As DrateTix.DralaNor_LookUp
+    Friend WithEvents cboFilterEntity As DrateTix.FMerge_LookUp
     Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents dgExcel As DrateTix.DralaNor_DataGridViewEntry
+    Friend WithEvents dgExcel As DrateTix.FMerge_DataGridViewEntry
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents chkImportExsiting As System.Windows.Forms.CheckBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents btnBrowseExport As System.Windows.Forms.Button
-    Friend WithEvents txtExportLocation As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtExportLocation As DrateTix.FMerge_TextBox
     Friend WithEvents BtnLoad As System.Windows.Forms.Button
-    Public WithEvents tlbBsForm As DrateTix.DralaNor_Toolbar
+    Public WithEvents tlbBsForm As DrateTix.FMerge_Toolbar
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents btnBrowseImport As System.Windows.Forms.Button
-    Friend WithEvents txtImportLocation As DrateTix.DralaNor_TextBox
+    Friend WithEvents txtImportLocation As DrateTix.FMerge_TextBox
     Friend WithEvents ShapeContainer1 As Microsoft.VisualBasic.PowerPacks.ShapeContainer
     Friend WithEvents LineShape1 As Microsoft.VisualBasic.PowerPacks.LineShape
     Friend WithEvents ErrorProvider As System.Windows.Forms.ErrorProvider

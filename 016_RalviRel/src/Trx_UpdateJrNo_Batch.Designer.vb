@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_UpdateJrNo_Batch
-	Inherits RalviRel.bsForm
+	Inherits DrateTix.bsForm
 
 	'Form overrides dispose to clean up the component list.
 	<System.Diagnostics.DebuggerNonUserCode()> _
@@ -244,7 +244,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		'
 		'txtPrefix
 		'
-		Me.txtPrefix.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+		Me.txtPrefix.DataType = DrateTix.FMerge_TextBox.intDataType.String
 		Me.txtPrefix.Location = New System.Drawing.Point(109, 178)
 		Me.txtPrefix.MaxLength = 10
 		Me.txtPrefix.Name = "txtPrefix"
@@ -259,7 +259,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboEntity.assemblyName = "ObreRix"
 		Me.cboEntity.BackColor = System.Drawing.Color.Transparent
 		Me.cboEntity.ConnectionString = Nothing
-		Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+		Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
 		Me.cboEntity.DecimalPoint = 0
 		Me.cboEntity.IncludeField = Nothing
 		Me.cboEntity.IncludeID = False
@@ -268,7 +268,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboEntity.MaxLength = Nothing
 		Me.cboEntity.Name = "cboEntity"
 		Me.cboEntity.OrderBy = Nothing
-		Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoreProcedure
+		Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
 		Me.cboEntity.ReturnValue = Nothing
 		Me.cboEntity.RowsPerPage = 0
 		Me.cboEntity.SetQuerry = Nothing
@@ -295,7 +295,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboInvestingCo.assemblyName = "ObreRix"
 		Me.cboInvestingCo.BackColor = System.Drawing.Color.Transparent
 		Me.cboInvestingCo.ConnectionString = Nothing
-		Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+		Me.cboInvestingCo.DataType = DrateTix.FMerge_LookUp.intDataType.String
 		Me.cboInvestingCo.DecimalPoint = 0
 		Me.cboInvestingCo.IncludeField = Nothing
 		Me.cboInvestingCo.IncludeID = False
@@ -304,7 +304,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboInvestingCo.MaxLength = Nothing
 		Me.cboInvestingCo.Name = "cboInvestingCo"
 		Me.cboInvestingCo.OrderBy = Nothing
-		Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoreProcedure
+		Me.cboInvestingCo.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
 		Me.cboInvestingCo.ReturnValue = Nothing
 		Me.cboInvestingCo.RowsPerPage = 0
 		Me.cboInvestingCo.SetQuerry = Nothing
@@ -353,7 +353,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboJournalType.assemblyName = "ObreRix"
 		Me.cboJournalType.BackColor = System.Drawing.Color.Transparent
 		Me.cboJournalType.ConnectionString = Nothing
-		Me.cboJournalType.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+		Me.cboJournalType.DataType = DrateTix.FMerge_LookUp.intDataType.String
 		Me.cboJournalType.DecimalPoint = 0
 		Me.cboJournalType.IncludeField = Nothing
 		Me.cboJournalType.IncludeID = False
@@ -362,7 +362,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboJournalType.MaxLength = Nothing
 		Me.cboJournalType.Name = "cboJournalType"
 		Me.cboJournalType.OrderBy = Nothing
-		Me.cboJournalType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoreProcedure
+		Me.cboJournalType.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
 		Me.cboJournalType.ReturnValue = Nothing
 		Me.cboJournalType.RowsPerPage = 0
 		Me.cboJournalType.SetQuerry = Nothing
@@ -389,7 +389,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboYear.assemblyName = Nothing
 		Me.cboYear.BackColor = System.Drawing.Color.Transparent
 		Me.cboYear.ConnectionString = Nothing
-		Me.cboYear.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+		Me.cboYear.DataType = DrateTix.FMerge_LookUp.intDataType.String
 		Me.cboYear.DecimalPoint = 0
 		Me.cboYear.IncludeField = Nothing
 		Me.cboYear.IncludeID = False
@@ -398,7 +398,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboYear.MaxLength = Nothing
 		Me.cboYear.Name = "cboYear"
 		Me.cboYear.OrderBy = Nothing
-		Me.cboYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoreProcedure
+		Me.cboYear.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
 		Me.cboYear.ReturnValue = Nothing
 		Me.cboYear.RowsPerPage = 0
 		Me.cboYear.SetQuerry = Nothing
@@ -426,7 +426,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboToPeriod.assemblyName = Nothing
 		Me.cboToPeriod.BackColor = System.Drawing.Color.Transparent
 		Me.cboToPeriod.ConnectionString = Nothing
-		Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+		Me.cboToPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
 		Me.cboToPeriod.DecimalPoint = 0
 		Me.cboToPeriod.IncludeField = Nothing
 		Me.cboToPeriod.IncludeID = False
@@ -435,7 +435,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboToPeriod.MaxLength = Nothing
 		Me.cboToPeriod.Name = "cboToPeriod"
 		Me.cboToPeriod.OrderBy = Nothing
-		Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoreProcedure
+		Me.cboToPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
 		Me.cboToPeriod.ReturnValue = Nothing
 		Me.cboToPeriod.RowsPerPage = 0
 		Me.cboToPeriod.SetQuerry = Nothing
@@ -463,7 +463,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboFromPeriod.assemblyName = Nothing
 		Me.cboFromPeriod.BackColor = System.Drawing.Color.Transparent
 		Me.cboFromPeriod.ConnectionString = Nothing
-		Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+		Me.cboFromPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
 		Me.cboFromPeriod.DecimalPoint = 0
 		Me.cboFromPeriod.IncludeField = Nothing
 		Me.cboFromPeriod.IncludeID = False
@@ -472,7 +472,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboFromPeriod.MaxLength = Nothing
 		Me.cboFromPeriod.Name = "cboFromPeriod"
 		Me.cboFromPeriod.OrderBy = Nothing
-		Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoreProcedure
+		Me.cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
 		Me.cboFromPeriod.ReturnValue = Nothing
 		Me.cboFromPeriod.RowsPerPage = 0
 		Me.cboFromPeriod.SetQuerry = Nothing
@@ -494,8 +494,8 @@ Partial Class Trx_UpdateJrNo_Batch
 		'
 		'txtRunningNo
 		'
-		Me.txtRunningNo.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-		Me.txtRunningNo.DataType = DrateTix.FMerge_NumberBox.intDataType.Int
+		Me.txtRunningNo.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+		Me.txtRunningNo.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
 		Me.txtRunningNo.DecimalPoint = 0
 		Me.txtRunningNo.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
 		Me.txtRunningNo.Location = New System.Drawing.Point(636, 178)
@@ -542,7 +542,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboSortBy.assemblyName = "ObreRix"
 		Me.cboSortBy.BackColor = System.Drawing.Color.Transparent
 		Me.cboSortBy.ConnectionString = Nothing
-		Me.cboSortBy.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+		Me.cboSortBy.DataType = DrateTix.FMerge_LookUp.intDataType.String
 		Me.cboSortBy.DecimalPoint = 0
 		Me.cboSortBy.IncludeField = Nothing
 		Me.cboSortBy.IncludeID = False
@@ -551,7 +551,7 @@ Partial Class Trx_UpdateJrNo_Batch
 		Me.cboSortBy.MaxLength = Nothing
 		Me.cboSortBy.Name = "cboSortBy"
 		Me.cboSortBy.OrderBy = Nothing
-		Me.cboSortBy.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoreProcedure
+		Me.cboSortBy.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
 		Me.cboSortBy.ReturnValue = Nothing
 		Me.cboSortBy.RowsPerPage = 0
 		Me.cboSortBy.SetQuerry = Nothing

@@ -42,7 +42,7 @@ Public Class clsDictionary
 
     End Function
 
-    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.DralaNor_DataGridView_Ext) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext) As Boolean
         Try
             Dim dsTemp As DataSet
             Dim sSQL As String
@@ -75,7 +75,7 @@ Public Class clsDictionary
     ''' typed in the form or imported from Excel, depending on whether the import box still holds
     ''' strDefLocation.
     ''' </summary>
-    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtExcelDescription As DrateTix.DralaNor_TextBox, ByRef txtDescription As DrateTix.DralaNor_TextBox, ByRef sFinDictionaryCode As String, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtExcelDescription As DrateTix.FMerge_TextBox, ByRef txtDescription As DrateTix.FMerge_TextBox, ByRef sFinDictionaryCode As String, _
                                 ByRef txtImport As TextBox, ByRef btnImport As Button) As Boolean
         Try
             gf_Validate = True
@@ -120,7 +120,7 @@ Public Class clsDictionary
     ''' Checks run in order, and the first failure sets one error mark and stops. The database
     ''' duplicate check runs last, only after all text rules pass.
     ''' </summary>
-    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtExcelDescription As DrateTix.DralaNor_TextBox, ByRef txtDescription As DrateTix.DralaNor_TextBox, ByRef sFinDictionaryCode As String) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtExcelDescription As DrateTix.FMerge_TextBox, ByRef txtDescription As DrateTix.FMerge_TextBox, ByRef sFinDictionaryCode As String) As Boolean
         Try
             gf_Validate = True
 
@@ -175,7 +175,7 @@ Public Class clsDictionary
         End Try
     End Function
 
-    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtText As DrateTix.DralaNor_TextBox) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtText As DrateTix.FMerge_TextBox) As Boolean
         Try
             gf_Validate = True
 
@@ -201,7 +201,7 @@ Public Class clsDictionary
     ''' A duplicate means both Level5 and Level4 match an existing row. The same Excel description
     ''' with a different Description is allowed.
     ''' </summary>
-    Private Function gf_ValidateRedundant(ByRef ErrorProvider As ErrorProvider, ByRef txtExcelDescription As DrateTix.DralaNor_TextBox, ByRef txtDescription As DrateTix.DralaNor_TextBox, ByRef sFinDictionaryCode As String) As Boolean
+    Private Function gf_ValidateRedundant(ByRef ErrorProvider As ErrorProvider, ByRef txtExcelDescription As DrateTix.FMerge_TextBox, ByRef txtDescription As DrateTix.FMerge_TextBox, ByRef sFinDictionaryCode As String) As Boolean
         Try
             gf_ValidateRedundant = True
 
@@ -299,7 +299,7 @@ Public Class clsDictionary
         End Try
     End Function
 
-    Public Overloads Function gf_SaveRecord(ByRef sFinDictionaryCode As String, ByRef txtExcelDescription As DrateTix.DralaNor_TextBox, ByRef txtDescription As DrateTix.DralaNor_TextBox, _
+    Public Overloads Function gf_SaveRecord(ByRef sFinDictionaryCode As String, ByRef txtExcelDescription As DrateTix.FMerge_TextBox, ByRef txtDescription As DrateTix.FMerge_TextBox, _
                                   ByRef txtImport As TextBox, ByRef sFormName As String) As Boolean
         Dim pSP_Insert_UserFirm As SqlClient.SqlParameter
         Dim pSP_Insert_UserFirm_GroupCode As SqlClient.SqlParameter
@@ -425,7 +425,7 @@ Public Class clsDictionary
         End Try
     End Function
 
-    Public Overloads Function gf_RetrieveRecord(ByRef sFinDictionaryCode As String, ByRef txtExcelDescription As DrateTix.DralaNor_TextBox, ByRef txtDescription As DrateTix.DralaNor_TextBox) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinDictionaryCode As String, ByRef txtExcelDescription As DrateTix.FMerge_TextBox, ByRef txtDescription As DrateTix.FMerge_TextBox) As Boolean
         Try
             gf_RetrieveRecord = True
 
@@ -753,7 +753,7 @@ Public Class clsDictionary
 
     'Export Report
 
-    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtFileName As DrateTix.DralaNor_TextBox, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtFileName As DrateTix.FMerge_TextBox, _
                                 ByRef txtExport As TextBox, ByRef btnExport As Button) As Boolean
         Try
             gf_Validate = True
@@ -778,7 +778,7 @@ Public Class clsDictionary
         End Try
     End Function
 
-    Public Function ExportData(ByRef txtFileName As DrateTix.DralaNor_TextBox, ByRef txtExport As TextBox, ByRef sFormName As String) As Boolean
+    Public Function ExportData(ByRef txtFileName As DrateTix.FMerge_TextBox, ByRef txtExport As TextBox, ByRef sFormName As String) As Boolean
         Try
             ExportData = True
 
@@ -796,7 +796,7 @@ Public Class clsDictionary
         End Try
     End Function
 
-    Public Function gf_LoadReport(ByRef strLocation As String, ByRef txtFileName As DrateTix.DralaNor_TextBox, ByRef sFormName As String) As Boolean
+    Public Function gf_LoadReport(ByRef strLocation As String, ByRef txtFileName As DrateTix.FMerge_TextBox, ByRef sFormName As String) As Boolean
         Try
             gf_LoadReport = True
             Dim rv As New Microsoft.Reporting.WinForms.ReportViewer

@@ -149,7 +149,7 @@ End Function
             With cboPeriod
                 .ConnectionString = strConnection
 
-                .QuerryType = Global.DrateTix.FMerge_LookUp.intQuerryType.SQL
+                .QuerryType = Global.DrateTix.FMerge_LookUp.intQuerryType.Normal
                 .SetQuerry = "SELECT Fin_Period_Code, FiscalPeriod FROM M_Period WITH (NOLOCK)"
                 .WhereClause = "WHERE GroupCode = '" & GroupId & "' AND " & _
                                 "      Fin_Year_Code = (SELECT Fin_Year_Code FROM M_Year WITH (NOLOCK) " & _
@@ -329,8 +329,8 @@ End Function
             dDSEntitySType = New DataSet
 
             If cboEntity.Text.Trim <> "" And cboLevel.Text.Trim <> "" Then
-                strEntityCode = cboEntity.get_Text("Fin_Entity_Main_Code")
-                strBGroupOnly = cboLevel.get_Text("bGroupOnly")
+                strEntityCode = cboEntity.Text("Fin_Entity_Main_Code")
+                strBGroupOnly = cboLevel.Text("bGroupOnly")
 
                 ' The "Entity" level reads the short description from the entity main table. The
                 ' "Group" level reads it from the joined details table, and only the first row
@@ -597,10 +597,10 @@ Quit:
                 strSPName = "Finproc_Rpt_Package_GLTranx_Batch_MainInsert"
 
                 SqlPRMstrDefaultDirectory.Value = Trim(txtLocation.Text)
-                SqlPRMiEntityCode.Value = cboEntity.get_Text("Fin_Entity_Main_Code")
+                SqlPRMiEntityCode.Value = cboEntity.Text("Fin_Entity_Main_Code")
                 ' Stored as the text "TRUE" or "FALSE". Reload at 741 and export at 972 both
                 ' expect exactly that text.
-                SqlPRMiELevel.Value = cboLevel.get_Text("bGroupOnly")
+                SqlPRMiELevel.Value = cboLevel.Text("bGroupOnly")
                 SqlPRMiSuffix.Value = Trim(txtSuffix.Text)
                 SqlPRMiDefaultFileName.Value = chkDefaultName.Checked
                 ' With default naming on, no name is stored. Reload rebuilds it at 747 from
@@ -610,7 +610,7 @@ Quit:
                 Else
                     SqlPRMiDefaultName.Value = Trim(txtFileName.Text)
                 End If
-                SqlPRMiExcludeActivity.Value = cboExcludeActivity.get_Text("bExcludeNoActivity")
+                SqlPRMiExcludeActivity.Value = cboExcludeActivity.Text("bExcludeNoActivity")
                 SqlPRMiEditActivity.Value = chkEdit.Checked
                 SqlPRMiDoNotRemove.Value = chkDoNotRemove.Checked
 

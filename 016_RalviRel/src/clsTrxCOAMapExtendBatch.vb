@@ -122,7 +122,7 @@ Public Class clsTrxCOAMapExtendBatch : Inherits clsData
         Dim sSql As String
 
         Try
-            sTargetGroupCode = cboTargetGroupFile.get_Text("GroupCode")
+            sTargetGroupCode = cboTargetGroupFile.Text("GroupCode")
             sSql = "SELECT * FROM M_GroupProfile WITH (NOLOCK) WHERE GroupCode= '" & sTargetGroupCode & "'"
             dsTargetGroupCode = gf_ExecuteDataset(sSql)
 
@@ -294,9 +294,9 @@ Public Class clsTrxCOAMapExtendBatch : Inherits clsData
 
             spar_TargetGroupCode.Value = sTargetGroupCode
             spar_TargetPeriodCode.Value = sTargetPeriodCode
-            spar_EntityType.Value = cboEntityType.get_Text("ParameterID")
+            spar_EntityType.Value = cboEntityType.Text("ParameterID")
             spar_SourceGroupCode.Value = GroupId
-            spar_SourceEntityCode.Value = cboEntity.get_Text("Fin_Entity_Main_Code")
+            spar_SourceEntityCode.Value = cboEntity.Text("Fin_Entity_Main_Code")
 
             ds = gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, sSP, spar_TargetGroupCode, spar_TargetPeriodCode, spar_EntityType, spar_SourceGroupCode, spar_SourceEntityCode)
 
@@ -339,7 +339,7 @@ Public Class clsTrxCOAMapExtendBatch : Inherits clsData
                 Return False
             End If
 
-            sSaurceEntityCode = cboEntity.get_Text("Fin_Entity_Main_Code")
+            sSaurceEntityCode = cboEntity.Text("Fin_Entity_Main_Code")
 
             If txtLocation.Text.Trim = "" Then
                 ErrorProvider.SetError(txtLocation, resourcesError.GetString("LocationBlank"))
@@ -435,7 +435,7 @@ Public Class clsTrxCOAMapExtendBatch : Inherits clsData
 
             gf_ImportExtendCOAMap = True
 
-            sSourceEntityCode = cboEntity.get_Text("Fin_Entity_Main_Code")
+            sSourceEntityCode = cboEntity.Text("Fin_Entity_Main_Code")
             sBizType = cboEntity.Text
             sTargetEntityCode = "" : sTargetEntityFrontCode = "" : sTargetShortDescription = "" : sTargetEntity = "" : sRemark = ""
 

@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Trx_DisSeg_Assets
-    Inherits FmergeWizard.bsForm
+    Inherits DrateTix.bsForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -122,7 +122,7 @@ Partial Class Trx_DisSeg_Assets
         'txtAccountCode
         '
         Me.txtAccountCode.BackColor = System.Drawing.Color.LightYellow
-        Me.txtAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtAccountCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAccountCode.Location = New System.Drawing.Point(189, 54)
         Me.txtAccountCode.Name = "txtAccountCode"
         Me.txtAccountCode.ReadOnly = True
@@ -132,7 +132,7 @@ Partial Class Trx_DisSeg_Assets
         'txtDescription
         '
         Me.txtDescription.BackColor = System.Drawing.Color.LightYellow
-        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDescription.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDescription.Location = New System.Drawing.Point(189, 86)
         Me.txtDescription.Name = "txtDescription"
         Me.txtDescription.ReadOnly = True
@@ -273,7 +273,7 @@ Partial Class Trx_DisSeg_Assets
         'txtDbBalance
         '
         Me.txtDbBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtDbBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer_Value
+        Me.txtDbBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtDbBalance.DecimalPoint = 0
         Me.txtDbBalance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDbBalance.Location = New System.Drawing.Point(189, 118)
@@ -297,7 +297,7 @@ Partial Class Trx_DisSeg_Assets
         'txtCrBalance
         '
         Me.txtCrBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.txtCrBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer_Value
+        Me.txtCrBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtCrBalance.DecimalPoint = 0
         Me.txtCrBalance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCrBalance.Location = New System.Drawing.Point(347, 119)

@@ -295,9 +295,9 @@ Partial Class W_AcquisitionGoodwill
         '
         'txtInvestment
         '
-        Me.txtInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NO
+        Me.txtInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtInvestment.BackColor = System.Drawing.Color.White
-        Me.txtInvestment.DataType = DrateTix.FMerge_NumberBox.intDataType.Text
+        Me.txtInvestment.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtInvestment.DecimalPoint = 0
         Me.txtInvestment.Enabled = False
         Me.txtInvestment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -323,7 +323,7 @@ Partial Class W_AcquisitionGoodwill
         'txtGoodwill
         '
         Me.txtGoodwill.BackColor = System.Drawing.Color.White
-        Me.txtGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtGoodwill.Enabled = False
         Me.txtGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtGoodwill.Location = New System.Drawing.Point(456, 353)
@@ -373,7 +373,7 @@ Partial Class W_AcquisitionGoodwill
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(636, 394)
@@ -385,7 +385,7 @@ Partial Class W_AcquisitionGoodwill
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(493, 394)
@@ -595,7 +595,7 @@ Partial Class W_AcquisitionGoodwill
         Me.cboInvestment.assemblyName = "ObreRix"
         Me.cboInvestment.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestment.ConnectionString = Nothing
-        Me.cboInvestment.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboInvestment.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestment.DecimalPoint = 0
         Me.cboInvestment.IncludeField = Nothing
         Me.cboInvestment.IncludeID = False
@@ -604,7 +604,7 @@ Partial Class W_AcquisitionGoodwill
         Me.cboInvestment.MaxLength = Nothing
         Me.cboInvestment.Name = "cboInvestment"
         Me.cboInvestment.OrderBy = Nothing
-        Me.cboInvestment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.cboInvestment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestment.ReturnValue = Nothing
         Me.cboInvestment.RowsPerPage = 0
         Me.cboInvestment.SetQuerry = Nothing
@@ -630,7 +630,7 @@ Partial Class W_AcquisitionGoodwill
         Me.cboGoodwill.assemblyName = "ObreRix"
         Me.cboGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboGoodwill.ConnectionString = Nothing
-        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGoodwill.DecimalPoint = 0
         Me.cboGoodwill.IncludeField = Nothing
         Me.cboGoodwill.IncludeID = False
@@ -639,7 +639,7 @@ Partial Class W_AcquisitionGoodwill
         Me.cboGoodwill.MaxLength = Nothing
         Me.cboGoodwill.Name = "cboGoodwill"
         Me.cboGoodwill.OrderBy = Nothing
-        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGoodwill.ReturnValue = Nothing
         Me.cboGoodwill.RowsPerPage = 0
         Me.cboGoodwill.SetQuerry = Nothing
@@ -806,8 +806,8 @@ Partial Class W_AcquisitionGoodwill
         '
         'numAddAvrRate
         '
-        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.YES_
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Float
+        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddAvrRate.Location = New System.Drawing.Point(401, 58)
@@ -819,7 +819,7 @@ Partial Class W_AcquisitionGoodwill
         '
         'numAddAvrDesc
         '
-        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrDesc.Enabled = False
         Me.numAddAvrDesc.Location = New System.Drawing.Point(250, 58)
         Me.numAddAvrDesc.Name = "numAddAvrDesc"
@@ -829,7 +829,7 @@ Partial Class W_AcquisitionGoodwill
         '
         'numAddAvrCode
         '
-        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrCode.Enabled = False
         Me.numAddAvrCode.Location = New System.Drawing.Point(183, 58)
         Me.numAddAvrCode.Name = "numAddAvrCode"
@@ -857,8 +857,8 @@ Partial Class W_AcquisitionGoodwill
         '
         'numAcqRate
         '
-        Me.numAcqRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.YES_
-        Me.numAcqRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Float
+        Me.numAcqRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAcqRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAcqRate.DecimalPoint = 13
         Me.numAcqRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAcqRate.Location = New System.Drawing.Point(401, 34)
@@ -870,7 +870,7 @@ Partial Class W_AcquisitionGoodwill
         '
         'numAcqDesc
         '
-        Me.numAcqDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAcqDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqDesc.Enabled = False
         Me.numAcqDesc.Location = New System.Drawing.Point(250, 34)
         Me.numAcqDesc.Name = "numAcqDesc"
@@ -880,7 +880,7 @@ Partial Class W_AcquisitionGoodwill
         '
         'numAcqCode
         '
-        Me.numAcqCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAcqCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqCode.Enabled = False
         Me.numAcqCode.Location = New System.Drawing.Point(183, 34)
         Me.numAcqCode.Name = "numAcqCode"
@@ -1256,9 +1256,9 @@ Partial Class W_AcquisitionGoodwill
         '
         'numShareholding
         '
-        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.YES_
+        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numShareholding.BackColor = System.Drawing.Color.White
-        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Float
+        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
         Me.numShareholding.Enabled = False
         Me.numShareholding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1468,9 +1468,9 @@ Partial Class W_AcquisitionGoodwill
         '
         'numNetConsideration
         '
-        Me.numNetConsideration.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.YES_
+        Me.numNetConsideration.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numNetConsideration.BackColor = System.Drawing.Color.White
-        Me.numNetConsideration.DataType = DrateTix.FMerge_NumberBox.intDataType.Float
+        Me.numNetConsideration.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numNetConsideration.DecimalPoint = 7
         Me.numNetConsideration.Enabled = False
         Me.numNetConsideration.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1484,8 +1484,8 @@ Partial Class W_AcquisitionGoodwill
         '
         'numControllingStakePremium
         '
-        Me.numControllingStakePremium.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.YES_
-        Me.numControllingStakePremium.DataType = DrateTix.FMerge_NumberBox.intDataType.Float
+        Me.numControllingStakePremium.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numControllingStakePremium.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numControllingStakePremium.DecimalPoint = 7
         Me.numControllingStakePremium.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numControllingStakePremium.Location = New System.Drawing.Point(177, 379)
@@ -1506,9 +1506,9 @@ Partial Class W_AcquisitionGoodwill
         '
         'numCost
         '
-        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.YES_
+        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numCost.BackColor = System.Drawing.Color.White
-        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Float
+        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 13
         Me.numCost.Enabled = False
         Me.numCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1541,9 +1541,9 @@ Partial Class W_AcquisitionGoodwill
         '
         'numSharePurchase
         '
-        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.YES_
+        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numSharePurchase.BackColor = System.Drawing.Color.White
-        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Float
+        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharePurchase.DecimalPoint = 7
         Me.numSharePurchase.Enabled = False
         Me.numSharePurchase.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1566,9 +1566,9 @@ Partial Class W_AcquisitionGoodwill
         '
         'numInvestmentCost
         '
-        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.YES_
+        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numInvestmentCost.BackColor = System.Drawing.Color.White
-        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Float
+        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
         Me.numInvestmentCost.Enabled = False
         Me.numInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1768,7 +1768,7 @@ Partial Class W_AcquisitionGoodwill
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(196, 194)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -1783,7 +1783,7 @@ Partial Class W_AcquisitionGoodwill
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -1792,7 +1792,7 @@ Partial Class W_AcquisitionGoodwill
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -1849,7 +1849,7 @@ Partial Class W_AcquisitionGoodwill
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -1858,7 +1858,7 @@ Partial Class W_AcquisitionGoodwill
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NotText
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -1875,7 +1875,7 @@ Partial Class W_AcquisitionGoodwill
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -1884,7 +1884,7 @@ Partial Class W_AcquisitionGoodwill
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing

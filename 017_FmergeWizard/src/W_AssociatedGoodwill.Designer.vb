@@ -288,7 +288,7 @@ Partial Class W_AssociatedGoodwill
         '
         'txtInvestment
         '
-        Me.txtInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NoNegative
+        Me.txtInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.txtInvestment.BackColor = System.Drawing.Color.White
         Me.txtInvestment.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.txtInvestment.DecimalPoint = 0
@@ -567,7 +567,7 @@ Partial Class W_AssociatedGoodwill
         Me.cboInvestment.assemblyName = "ObreRix"
         Me.cboInvestment.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestment.ConnectionString = Nothing
-        Me.cboInvestment.DataType = DrateTix.FMerge_LookUp.intDataType.SmallInt
+        Me.cboInvestment.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestment.DecimalPoint = 0
         Me.cboInvestment.IncludeField = Nothing
         Me.cboInvestment.IncludeID = False
@@ -602,7 +602,7 @@ Partial Class W_AssociatedGoodwill
         Me.cboGoodwill.assemblyName = "ObreRix"
         Me.cboGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboGoodwill.ConnectionString = Nothing
-        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.SmallInt
+        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGoodwill.DecimalPoint = 0
         Me.cboGoodwill.IncludeField = Nothing
         Me.cboGoodwill.IncludeID = False
@@ -786,8 +786,8 @@ Partial Class W_AssociatedGoodwill
         '
         'numAvrRate
         '
-        Me.numAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeNumeric
-        Me.numAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Double
+        Me.numAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAvrRate.DecimalPoint = 13
         Me.numAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAvrRate.Location = New System.Drawing.Point(402, 55)
@@ -828,8 +828,8 @@ Partial Class W_AssociatedGoodwill
         '
         'numClosingRate
         '
-        Me.numClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeNumeric
-        Me.numClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Double
+        Me.numClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numClosingRate.DecimalPoint = 13
         Me.numClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numClosingRate.Location = New System.Drawing.Point(402, 33)
@@ -1215,9 +1215,9 @@ Partial Class W_AssociatedGoodwill
         '
         'numShareholding
         '
-        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeNumeric
+        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numShareholding.BackColor = System.Drawing.Color.White
-        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Double
+        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
         Me.numShareholding.Enabled = False
         Me.numShareholding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1413,9 +1413,9 @@ Partial Class W_AssociatedGoodwill
         '
         'numCost
         '
-        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeNumeric
+        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numCost.BackColor = System.Drawing.Color.White
-        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Double
+        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 13
         Me.numCost.Enabled = False
         Me.numCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1448,9 +1448,9 @@ Partial Class W_AssociatedGoodwill
         '
         'numSharePurchase
         '
-        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeNumeric
+        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numSharePurchase.BackColor = System.Drawing.Color.White
-        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Double
+        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharePurchase.DecimalPoint = 7
         Me.numSharePurchase.Enabled = False
         Me.numSharePurchase.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1473,9 +1473,9 @@ Partial Class W_AssociatedGoodwill
         '
         'numInvestmentCost
         '
-        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeNumeric
+        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numInvestmentCost.BackColor = System.Drawing.Color.White
-        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Double
+        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
         Me.numInvestmentCost.Enabled = False
         Me.numInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1689,7 +1689,7 @@ Partial Class W_AssociatedGoodwill
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.SmallInt
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -1755,7 +1755,7 @@ Partial Class W_AssociatedGoodwill
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.SmallInt
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -1764,7 +1764,7 @@ Partial Class W_AssociatedGoodwill
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Criterial
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -1781,7 +1781,7 @@ Partial Class W_AssociatedGoodwill
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.SmallInt
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False

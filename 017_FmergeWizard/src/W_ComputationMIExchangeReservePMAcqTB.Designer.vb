@@ -324,7 +324,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(636, 394)
@@ -335,7 +335,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(493, 394)
@@ -553,7 +553,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         Me.cboExchangeReserve.assemblyName = "ObreRix"
         Me.cboExchangeReserve.BackColor = System.Drawing.Color.Transparent
         Me.cboExchangeReserve.ConnectionString = Nothing
-        Me.cboExchangeReserve.DataType = DrateTix.FMerge_LookUp.intDataType.CharactersOnly
+        Me.cboExchangeReserve.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboExchangeReserve.DecimalPoint = 0
         Me.cboExchangeReserve.IncludeField = Nothing
         Me.cboExchangeReserve.IncludeID = False
@@ -562,7 +562,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         Me.cboExchangeReserve.MaxLength = Nothing
         Me.cboExchangeReserve.Name = "cboExchangeReserve"
         Me.cboExchangeReserve.OrderBy = Nothing
-        Me.cboExchangeReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboExchangeReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboExchangeReserve.ReturnValue = Nothing
         Me.cboExchangeReserve.RowsPerPage = 0
         Me.cboExchangeReserve.SetQuerry = Nothing
@@ -588,7 +588,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         Me.cboMinorityInterest.assemblyName = "ObreRix"
         Me.cboMinorityInterest.BackColor = System.Drawing.Color.Transparent
         Me.cboMinorityInterest.ConnectionString = Nothing
-        Me.cboMinorityInterest.DataType = DrateTix.FMerge_LookUp.intDataType.CharactersOnly
+        Me.cboMinorityInterest.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMinorityInterest.DecimalPoint = 0
         Me.cboMinorityInterest.IncludeField = Nothing
         Me.cboMinorityInterest.IncludeID = False
@@ -597,7 +597,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         Me.cboMinorityInterest.MaxLength = Nothing
         Me.cboMinorityInterest.Name = "cboMinorityInterest"
         Me.cboMinorityInterest.OrderBy = Nothing
-        Me.cboMinorityInterest.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboMinorityInterest.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMinorityInterest.ReturnValue = Nothing
         Me.cboMinorityInterest.RowsPerPage = 0
         Me.cboMinorityInterest.SetQuerry = Nothing
@@ -785,8 +785,8 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numPrevAvrRate
         '
-        Me.numPrevAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Significant
-        Me.numPrevAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalNumber
+        Me.numPrevAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numPrevAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numPrevAvrRate.DecimalPoint = 13
         Me.numPrevAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numPrevAvrRate.Location = New System.Drawing.Point(402, 54)
@@ -798,7 +798,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numPrevAvrDesc
         '
-        Me.numPrevAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.numPrevAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numPrevAvrDesc.Enabled = False
         Me.numPrevAvrDesc.Location = New System.Drawing.Point(251, 54)
         Me.numPrevAvrDesc.Name = "numPrevAvrDesc"
@@ -808,7 +808,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numPrevTBAvrCode
         '
-        Me.numPrevTBAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.numPrevTBAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numPrevTBAvrCode.Enabled = False
         Me.numPrevTBAvrCode.Location = New System.Drawing.Point(184, 54)
         Me.numPrevTBAvrCode.Name = "numPrevTBAvrCode"
@@ -827,8 +827,8 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numPrevTBClosingRate
         '
-        Me.numPrevTBClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Significant
-        Me.numPrevTBClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalNumber
+        Me.numPrevTBClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numPrevTBClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numPrevTBClosingRate.DecimalPoint = 13
         Me.numPrevTBClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numPrevTBClosingRate.Location = New System.Drawing.Point(402, 32)
@@ -840,7 +840,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numPrevTBClosingDesc
         '
-        Me.numPrevTBClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.numPrevTBClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numPrevTBClosingDesc.Enabled = False
         Me.numPrevTBClosingDesc.Location = New System.Drawing.Point(251, 32)
         Me.numPrevTBClosingDesc.Name = "numPrevTBClosingDesc"
@@ -850,7 +850,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'NumPrevTBClosingCode
         '
-        Me.NumPrevTBClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.NumPrevTBClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.NumPrevTBClosingCode.Enabled = False
         Me.NumPrevTBClosingCode.Location = New System.Drawing.Point(184, 32)
         Me.NumPrevTBClosingCode.Name = "NumPrevTBClosingCode"
@@ -1056,8 +1056,8 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numTBAvrRate
         '
-        Me.numTBAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Significant
-        Me.numTBAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalNumber
+        Me.numTBAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numTBAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTBAvrRate.DecimalPoint = 13
         Me.numTBAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numTBAvrRate.Location = New System.Drawing.Point(402, 54)
@@ -1069,7 +1069,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numTBAvrDesc
         '
-        Me.numTBAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.numTBAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numTBAvrDesc.Enabled = False
         Me.numTBAvrDesc.Location = New System.Drawing.Point(251, 54)
         Me.numTBAvrDesc.Name = "numTBAvrDesc"
@@ -1079,7 +1079,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numTBAvrCode
         '
-        Me.numTBAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.numTBAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numTBAvrCode.Enabled = False
         Me.numTBAvrCode.Location = New System.Drawing.Point(184, 54)
         Me.numTBAvrCode.Name = "numTBAvrCode"
@@ -1098,8 +1098,8 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numTBClosingRate
         '
-        Me.numTBClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Significant
-        Me.numTBClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalNumber
+        Me.numTBClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numTBClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTBClosingRate.DecimalPoint = 13
         Me.numTBClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numTBClosingRate.Location = New System.Drawing.Point(402, 32)
@@ -1111,7 +1111,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numTBClosingDesc
         '
-        Me.numTBClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.numTBClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numTBClosingDesc.Enabled = False
         Me.numTBClosingDesc.Location = New System.Drawing.Point(251, 32)
         Me.numTBClosingDesc.Name = "numTBClosingDesc"
@@ -1121,7 +1121,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numTBClosingCode
         '
-        Me.numTBClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.numTBClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numTBClosingCode.Enabled = False
         Me.numTBClosingCode.Location = New System.Drawing.Point(184, 32)
         Me.numTBClosingCode.Name = "numTBClosingCode"
@@ -1327,8 +1327,8 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numDispAvrRate
         '
-        Me.numDispAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Significant
-        Me.numDispAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalNumber
+        Me.numDispAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numDispAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDispAvrRate.DecimalPoint = 13
         Me.numDispAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDispAvrRate.Location = New System.Drawing.Point(402, 55)
@@ -1340,7 +1340,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numDispAvrDesc
         '
-        Me.numDispAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.numDispAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispAvrDesc.Enabled = False
         Me.numDispAvrDesc.Location = New System.Drawing.Point(251, 55)
         Me.numDispAvrDesc.Name = "numDispAvrDesc"
@@ -1350,7 +1350,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numDispAvrCode
         '
-        Me.numDispAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.numDispAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispAvrCode.Enabled = False
         Me.numDispAvrCode.Location = New System.Drawing.Point(184, 55)
         Me.numDispAvrCode.Name = "numDispAvrCode"
@@ -1369,8 +1369,8 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numDispClosingRate
         '
-        Me.numDispClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Significant
-        Me.numDispClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalNumber
+        Me.numDispClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numDispClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDispClosingRate.DecimalPoint = 13
         Me.numDispClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDispClosingRate.Location = New System.Drawing.Point(402, 33)
@@ -1382,7 +1382,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numDispClosingDesc
         '
-        Me.numDispClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.numDispClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispClosingDesc.Enabled = False
         Me.numDispClosingDesc.Location = New System.Drawing.Point(251, 33)
         Me.numDispClosingDesc.Name = "numDispClosingDesc"
@@ -1392,7 +1392,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numDispClosingCode
         '
-        Me.numDispClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.numDispClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispClosingCode.Enabled = False
         Me.numDispClosingCode.Location = New System.Drawing.Point(184, 33)
         Me.numDispClosingCode.Name = "numDispClosingCode"
@@ -1782,9 +1782,9 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numShareholding
         '
-        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Significant
+        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numShareholding.BackColor = System.Drawing.Color.White
-        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalNumber
+        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
         Me.numShareholding.Enabled = False
         Me.numShareholding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1994,9 +1994,9 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numCost
         '
-        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Significant
+        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numCost.BackColor = System.Drawing.Color.White
-        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalNumber
+        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 13
         Me.numCost.Enabled = False
         Me.numCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2031,9 +2031,9 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numSharePurchase
         '
-        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Significant
+        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numSharePurchase.BackColor = System.Drawing.Color.White
-        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalNumber
+        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharePurchase.DecimalPoint = 7
         Me.numSharePurchase.Enabled = False
         Me.numSharePurchase.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2057,9 +2057,9 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'numInvestmentCost
         '
-        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Significant
+        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numInvestmentCost.BackColor = System.Drawing.Color.White
-        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalNumber
+        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
         Me.numInvestmentCost.Enabled = False
         Me.numInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2273,7 +2273,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.DecimalNumber
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(197, 197)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -2288,7 +2288,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.CharactersOnly
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -2297,7 +2297,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -2354,7 +2354,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.CharactersOnly
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -2363,7 +2363,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -2380,7 +2380,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.CharactersOnly
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -2389,7 +2389,7 @@ Partial Class W_ComputationMIExchangeReservePMAcqTB
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing

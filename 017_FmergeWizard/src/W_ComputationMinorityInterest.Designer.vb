@@ -308,7 +308,7 @@ Partial Class W_ComputationMinorityInterest
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.AcceptValue
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(223, 193)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -334,7 +334,7 @@ Partial Class W_ComputationMinorityInterest
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.AcceptValue
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -371,7 +371,7 @@ Partial Class W_ComputationMinorityInterest
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.AcceptValue
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -380,7 +380,7 @@ Partial Class W_ComputationMinorityInterest
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableView
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -436,7 +436,7 @@ Partial Class W_ComputationMinorityInterest
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.AcceptValue
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -645,7 +645,7 @@ Partial Class W_ComputationMinorityInterest
         '
         'numShareholding
         '
-        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
+        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numShareholding.BackColor = System.Drawing.Color.White
         Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
@@ -860,7 +860,7 @@ Partial Class W_ComputationMinorityInterest
         '
         'numCost
         '
-        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
+        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numCost.BackColor = System.Drawing.Color.White
         Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 13
@@ -886,7 +886,7 @@ Partial Class W_ComputationMinorityInterest
         '
         'numSharesIssue
         '
-        Me.numSharesIssue.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
+        Me.numSharesIssue.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numSharesIssue.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharesIssue.DecimalPoint = 7
         Me.numSharesIssue.Enabled = False
@@ -911,7 +911,7 @@ Partial Class W_ComputationMinorityInterest
         '
         'numShareMI
         '
-        Me.numShareMI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
+        Me.numShareMI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numShareMI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareMI.DecimalPoint = 7
         Me.numShareMI.Enabled = False
@@ -946,7 +946,7 @@ Partial Class W_ComputationMinorityInterest
         '
         'numSharePurchase
         '
-        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
+        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numSharePurchase.BackColor = System.Drawing.Color.White
         Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharePurchase.DecimalPoint = 7
@@ -972,7 +972,7 @@ Partial Class W_ComputationMinorityInterest
         '
         'numInvestmentCost
         '
-        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
+        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numInvestmentCost.BackColor = System.Drawing.Color.White
         Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
@@ -1368,7 +1368,7 @@ Partial Class W_ComputationMinorityInterest
         '
         'numAcqRate
         '
-        Me.numAcqRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
+        Me.numAcqRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numAcqRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAcqRate.DecimalPoint = 13
         Me.numAcqRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1381,7 +1381,7 @@ Partial Class W_ComputationMinorityInterest
         '
         'numAcqDesc
         '
-        Me.numAcqDesc.DataType = DrateTix.FMerge_TextBox.intDataType.AcceptValue
+        Me.numAcqDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqDesc.Enabled = False
         Me.numAcqDesc.Location = New System.Drawing.Point(201, 34)
         Me.numAcqDesc.Name = "numAcqDesc"
@@ -1391,7 +1391,7 @@ Partial Class W_ComputationMinorityInterest
         '
         'numAcqCode
         '
-        Me.numAcqCode.DataType = DrateTix.FMerge_TextBox.intDataType.AcceptValue
+        Me.numAcqCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqCode.Enabled = False
         Me.numAcqCode.Location = New System.Drawing.Point(134, 34)
         Me.numAcqCode.Name = "numAcqCode"
@@ -1587,7 +1587,7 @@ Partial Class W_ComputationMinorityInterest
         Me.cboGoodwill.assemblyName = "ObreRix"
         Me.cboGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboGoodwill.ConnectionString = Nothing
-        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.AcceptValue
+        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGoodwill.DecimalPoint = 0
         Me.cboGoodwill.IncludeField = Nothing
         Me.cboGoodwill.IncludeID = False
@@ -1631,7 +1631,7 @@ Partial Class W_ComputationMinorityInterest
         Me.cboMinorityInterest.assemblyName = "ObreRix"
         Me.cboMinorityInterest.BackColor = System.Drawing.Color.Transparent
         Me.cboMinorityInterest.ConnectionString = Nothing
-        Me.cboMinorityInterest.DataType = DrateTix.FMerge_LookUp.intDataType.AcceptValue
+        Me.cboMinorityInterest.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMinorityInterest.DecimalPoint = 0
         Me.cboMinorityInterest.IncludeField = Nothing
         Me.cboMinorityInterest.IncludeID = False
@@ -2001,7 +2001,7 @@ Partial Class W_ComputationMinorityInterest
         'txtGoodwill
         '
         Me.txtGoodwill.BackColor = System.Drawing.Color.White
-        Me.txtGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.AcceptValue
+        Me.txtGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtGoodwill.Enabled = False
         Me.txtGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtGoodwill.Location = New System.Drawing.Point(444, 350)
@@ -2024,7 +2024,7 @@ Partial Class W_ComputationMinorityInterest
         'txtInvestment
         '
         Me.txtInvestment.BackColor = System.Drawing.Color.White
-        Me.txtInvestment.DataType = DrateTix.FMerge_TextBox.intDataType.AcceptValue
+        Me.txtInvestment.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtInvestment.Enabled = False
         Me.txtInvestment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtInvestment.Location = New System.Drawing.Point(444, 42)
@@ -2064,7 +2064,7 @@ Partial Class W_ComputationMinorityInterest
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.AcceptValue
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(635, 386)
@@ -2076,7 +2076,7 @@ Partial Class W_ComputationMinorityInterest
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.AcceptValue
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(493, 386)

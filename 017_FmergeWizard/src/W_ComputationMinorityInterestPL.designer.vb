@@ -455,7 +455,7 @@ Partial Class W_ComputationMinorityInterestPL
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.DataTypeIsString
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(635, 386)
@@ -466,7 +466,7 @@ Partial Class W_ComputationMinorityInterestPL
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.DataTypeIsString
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(493, 386)
@@ -683,7 +683,7 @@ Partial Class W_ComputationMinorityInterestPL
         Me.cboBalanceSheet.assemblyName = "ObreRix"
         Me.cboBalanceSheet.BackColor = System.Drawing.Color.Transparent
         Me.cboBalanceSheet.ConnectionString = Nothing
-        Me.cboBalanceSheet.DataType = DrateTix.FMerge_LookUp.intDataType.DataTypeIsString
+        Me.cboBalanceSheet.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboBalanceSheet.DecimalPoint = 0
         Me.cboBalanceSheet.IncludeField = Nothing
         Me.cboBalanceSheet.IncludeID = False
@@ -692,7 +692,7 @@ Partial Class W_ComputationMinorityInterestPL
         Me.cboBalanceSheet.MaxLength = Nothing
         Me.cboBalanceSheet.Name = "cboBalanceSheet"
         Me.cboBalanceSheet.OrderBy = Nothing
-        Me.cboBalanceSheet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboBalanceSheet.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboBalanceSheet.ReturnValue = Nothing
         Me.cboBalanceSheet.RowsPerPage = 0
         Me.cboBalanceSheet.SetQuerry = Nothing
@@ -718,7 +718,7 @@ Partial Class W_ComputationMinorityInterestPL
         Me.cboIncomeStatement.assemblyName = "ObreRix"
         Me.cboIncomeStatement.BackColor = System.Drawing.Color.Transparent
         Me.cboIncomeStatement.ConnectionString = Nothing
-        Me.cboIncomeStatement.DataType = DrateTix.FMerge_LookUp.intDataType.DataTypeIsString
+        Me.cboIncomeStatement.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboIncomeStatement.DecimalPoint = 0
         Me.cboIncomeStatement.IncludeField = Nothing
         Me.cboIncomeStatement.IncludeID = False
@@ -727,7 +727,7 @@ Partial Class W_ComputationMinorityInterestPL
         Me.cboIncomeStatement.MaxLength = Nothing
         Me.cboIncomeStatement.Name = "cboIncomeStatement"
         Me.cboIncomeStatement.OrderBy = Nothing
-        Me.cboIncomeStatement.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboIncomeStatement.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboIncomeStatement.ReturnValue = Nothing
         Me.cboIncomeStatement.RowsPerPage = 0
         Me.cboIncomeStatement.SetQuerry = Nothing
@@ -912,7 +912,7 @@ Partial Class W_ComputationMinorityInterestPL
         'numTBRate
         '
         Me.numTBRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numTBRate.DataType = DrateTix.FMerge_NumberBox.intDataType.NegativeNumber
+        Me.numTBRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTBRate.DecimalPoint = 13
         Me.numTBRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numTBRate.Location = New System.Drawing.Point(387, 33)
@@ -924,7 +924,7 @@ Partial Class W_ComputationMinorityInterestPL
         '
         'numTBDesc
         '
-        Me.numTBDesc.DataType = DrateTix.FMerge_TextBox.intDataType.DataTypeIsString
+        Me.numTBDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numTBDesc.Enabled = False
         Me.numTBDesc.Location = New System.Drawing.Point(236, 33)
         Me.numTBDesc.Name = "numTBDesc"
@@ -934,7 +934,7 @@ Partial Class W_ComputationMinorityInterestPL
         '
         'numTBCode
         '
-        Me.numTBCode.DataType = DrateTix.FMerge_TextBox.intDataType.DataTypeIsString
+        Me.numTBCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numTBCode.Enabled = False
         Me.numTBCode.Location = New System.Drawing.Point(169, 33)
         Me.numTBCode.Name = "numTBCode"
@@ -1137,7 +1137,7 @@ Partial Class W_ComputationMinorityInterestPL
         'numAddAvrRate
         '
         Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.NegativeNumber
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddAvrRate.Location = New System.Drawing.Point(385, 34)
@@ -1149,7 +1149,7 @@ Partial Class W_ComputationMinorityInterestPL
         '
         'numAddAvrDesc
         '
-        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.DataTypeIsString
+        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrDesc.Enabled = False
         Me.numAddAvrDesc.Location = New System.Drawing.Point(234, 34)
         Me.numAddAvrDesc.Name = "numAddAvrDesc"
@@ -1159,7 +1159,7 @@ Partial Class W_ComputationMinorityInterestPL
         '
         'numAddAvrCode
         '
-        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.DataTypeIsString
+        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrCode.Enabled = False
         Me.numAddAvrCode.Location = New System.Drawing.Point(167, 34)
         Me.numAddAvrCode.Name = "numAddAvrCode"
@@ -1551,7 +1551,7 @@ Partial Class W_ComputationMinorityInterestPL
         '
         Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numShareholding.BackColor = System.Drawing.Color.White
-        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.NegativeNumber
+        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
         Me.numShareholding.Enabled = False
         Me.numShareholding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1763,7 +1763,7 @@ Partial Class W_ComputationMinorityInterestPL
         '
         Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numCost.BackColor = System.Drawing.Color.White
-        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.NegativeNumber
+        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 13
         Me.numCost.Enabled = False
         Me.numCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1800,7 +1800,7 @@ Partial Class W_ComputationMinorityInterestPL
         '
         Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numSharePurchase.BackColor = System.Drawing.Color.White
-        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.NegativeNumber
+        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharePurchase.DecimalPoint = 7
         Me.numSharePurchase.Enabled = False
         Me.numSharePurchase.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1826,7 +1826,7 @@ Partial Class W_ComputationMinorityInterestPL
         '
         Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numInvestmentCost.BackColor = System.Drawing.Color.White
-        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.NegativeNumber
+        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
         Me.numInvestmentCost.Enabled = False
         Me.numInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2040,7 +2040,7 @@ Partial Class W_ComputationMinorityInterestPL
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.DataTypeIsString
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(198, 193)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -2066,7 +2066,7 @@ Partial Class W_ComputationMinorityInterestPL
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.DataTypeIsString
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -2075,7 +2075,7 @@ Partial Class W_ComputationMinorityInterestPL
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -2151,7 +2151,7 @@ Partial Class W_ComputationMinorityInterestPL
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.DataTypeIsString
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -2160,7 +2160,7 @@ Partial Class W_ComputationMinorityInterestPL
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.TableQuerry
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -2187,7 +2187,7 @@ Partial Class W_ComputationMinorityInterestPL
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.DataTypeIsString
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -2196,7 +2196,7 @@ Partial Class W_ComputationMinorityInterestPL
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcQuerry
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing

@@ -268,7 +268,7 @@ Partial Class W_DisposalGainLoss
         Me.cboGainLossInvestmentSubsi.assemblyName = "ObreRix"
         Me.cboGainLossInvestmentSubsi.BackColor = System.Drawing.Color.Transparent
         Me.cboGainLossInvestmentSubsi.ConnectionString = Nothing
-        Me.cboGainLossInvestmentSubsi.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGainLossInvestmentSubsi.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGainLossInvestmentSubsi.DecimalPoint = 0
         Me.cboGainLossInvestmentSubsi.IncludeField = Nothing
         Me.cboGainLossInvestmentSubsi.IncludeID = False
@@ -331,7 +331,7 @@ Partial Class W_DisposalGainLoss
         Me.cboAccImpairmentGoodwill.assemblyName = "ObreRix"
         Me.cboAccImpairmentGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboAccImpairmentGoodwill.ConnectionString = Nothing
-        Me.cboAccImpairmentGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboAccImpairmentGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAccImpairmentGoodwill.DecimalPoint = 0
         Me.cboAccImpairmentGoodwill.IncludeField = Nothing
         Me.cboAccImpairmentGoodwill.IncludeID = False
@@ -357,7 +357,7 @@ Partial Class W_DisposalGainLoss
         Me.cboGoodwillAcq.assemblyName = "ObreRix"
         Me.cboGoodwillAcq.BackColor = System.Drawing.Color.Transparent
         Me.cboGoodwillAcq.ConnectionString = Nothing
-        Me.cboGoodwillAcq.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGoodwillAcq.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGoodwillAcq.DecimalPoint = 0
         Me.cboGoodwillAcq.IncludeField = Nothing
         Me.cboGoodwillAcq.IncludeID = False
@@ -395,8 +395,8 @@ Partial Class W_DisposalGainLoss
         '
         'txtGoodwillOnAcquisition
         '
-        Me.txtGoodwillOnAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtGoodwillOnAcquisition.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberOnly
+        Me.txtGoodwillOnAcquisition.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtGoodwillOnAcquisition.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtGoodwillOnAcquisition.DecimalPoint = 0
         Me.txtGoodwillOnAcquisition.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtGoodwillOnAcquisition.Location = New System.Drawing.Point(508, 219)
@@ -418,8 +418,8 @@ Partial Class W_DisposalGainLoss
         '
         'txtPostAcqEquityInterest
         '
-        Me.txtPostAcqEquityInterest.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtPostAcqEquityInterest.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberOnly
+        Me.txtPostAcqEquityInterest.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtPostAcqEquityInterest.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPostAcqEquityInterest.DecimalPoint = 0
         Me.txtPostAcqEquityInterest.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPostAcqEquityInterest.Location = New System.Drawing.Point(508, 341)
@@ -431,8 +431,8 @@ Partial Class W_DisposalGainLoss
         '
         'txtGainLossRemeaurement
         '
-        Me.txtGainLossRemeaurement.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtGainLossRemeaurement.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberOnly
+        Me.txtGainLossRemeaurement.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtGainLossRemeaurement.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtGainLossRemeaurement.DecimalPoint = 0
         Me.txtGainLossRemeaurement.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtGainLossRemeaurement.Location = New System.Drawing.Point(508, 307)
@@ -500,7 +500,7 @@ Partial Class W_DisposalGainLoss
         Me.cboRealised.assemblyName = "ObreRix"
         Me.cboRealised.BackColor = System.Drawing.Color.Transparent
         Me.cboRealised.ConnectionString = Nothing
-        Me.cboRealised.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboRealised.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRealised.DecimalPoint = 0
         Me.cboRealised.IncludeField = Nothing
         Me.cboRealised.IncludeID = False
@@ -537,7 +537,7 @@ Partial Class W_DisposalGainLoss
         Me.cboOtherIncome.assemblyName = "ObreRix"
         Me.cboOtherIncome.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherIncome.ConnectionString = Nothing
-        Me.cboOtherIncome.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboOtherIncome.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherIncome.DecimalPoint = 0
         Me.cboOtherIncome.IncludeField = Nothing
         Me.cboOtherIncome.IncludeID = False
@@ -557,8 +557,8 @@ Partial Class W_DisposalGainLoss
         '
         'numAmortised
         '
-        Me.numAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.numAmortised.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberOnly
+        Me.numAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAmortised.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAmortised.DecimalPoint = 7
         Me.numAmortised.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAmortised.Location = New System.Drawing.Point(508, 55)
@@ -585,7 +585,7 @@ Partial Class W_DisposalGainLoss
         Me.cboAmortised.assemblyName = "ObreRix"
         Me.cboAmortised.BackColor = System.Drawing.Color.Transparent
         Me.cboAmortised.ConnectionString = Nothing
-        Me.cboAmortised.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboAmortised.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAmortised.DecimalPoint = 0
         Me.cboAmortised.IncludeField = Nothing
         Me.cboAmortised.IncludeID = False
@@ -846,8 +846,8 @@ Partial Class W_DisposalGainLoss
         '
         'numDispAvrRate
         '
-        Me.numDispAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numDispAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberOnly
+        Me.numDispAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numDispAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDispAvrRate.DecimalPoint = 13
         Me.numDispAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDispAvrRate.Location = New System.Drawing.Point(423, 53)
@@ -859,7 +859,7 @@ Partial Class W_DisposalGainLoss
         '
         'numDispAvrDesc
         '
-        Me.numDispAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numDispAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispAvrDesc.Enabled = False
         Me.numDispAvrDesc.Location = New System.Drawing.Point(272, 53)
         Me.numDispAvrDesc.Name = "numDispAvrDesc"
@@ -869,7 +869,7 @@ Partial Class W_DisposalGainLoss
         '
         'numDispAvrCode
         '
-        Me.numDispAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numDispAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispAvrCode.Enabled = False
         Me.numDispAvrCode.Location = New System.Drawing.Point(205, 53)
         Me.numDispAvrCode.Name = "numDispAvrCode"
@@ -888,8 +888,8 @@ Partial Class W_DisposalGainLoss
         '
         'numDispClosingRate
         '
-        Me.numDispClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numDispClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.NumberOnly
+        Me.numDispClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numDispClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDispClosingRate.DecimalPoint = 13
         Me.numDispClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDispClosingRate.Location = New System.Drawing.Point(423, 30)
@@ -901,7 +901,7 @@ Partial Class W_DisposalGainLoss
         '
         'numDispClosingDesc
         '
-        Me.numDispClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numDispClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispClosingDesc.Enabled = False
         Me.numDispClosingDesc.Location = New System.Drawing.Point(272, 30)
         Me.numDispClosingDesc.Name = "numDispClosingDesc"
@@ -911,7 +911,7 @@ Partial Class W_DisposalGainLoss
         '
         'numDispClosingCode
         '
-        Me.numDispClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numDispClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispClosingCode.Enabled = False
         Me.numDispClosingCode.Location = New System.Drawing.Point(205, 30)
         Me.numDispClosingCode.Name = "numDispClosingCode"

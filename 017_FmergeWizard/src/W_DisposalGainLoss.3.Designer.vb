@@ -210,7 +210,7 @@ Partial Class W_DisposalGainLoss
         '
         'numDisposalProceed
         '
-        Me.numDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeAllow
+        Me.numDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.numDisposalProceed.DecimalPoint = 7
         Me.numDisposalProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -454,7 +454,7 @@ Partial Class W_DisposalGainLoss
         '
         'numAcqAvrRate
         '
-        Me.numAcqAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeAllow
+        Me.numAcqAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numAcqAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.numAcqAvrRate.DecimalPoint = 13
         Me.numAcqAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -467,7 +467,7 @@ Partial Class W_DisposalGainLoss
         '
         'numAcqAvrDesc
         '
-        Me.numAcqAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAcqAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqAvrDesc.Enabled = False
         Me.numAcqAvrDesc.Location = New System.Drawing.Point(272, 52)
         Me.numAcqAvrDesc.Name = "numAcqAvrDesc"
@@ -477,7 +477,7 @@ Partial Class W_DisposalGainLoss
         '
         'numAcqAvrCode
         '
-        Me.numAcqAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAcqAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqAvrCode.Enabled = False
         Me.numAcqAvrCode.Location = New System.Drawing.Point(205, 52)
         Me.numAcqAvrCode.Name = "numAcqAvrCode"
@@ -496,7 +496,7 @@ Partial Class W_DisposalGainLoss
         '
         'numAcqClosingRate
         '
-        Me.numAcqClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NegativeAllow
+        Me.numAcqClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numAcqClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Integer
         Me.numAcqClosingRate.DecimalPoint = 13
         Me.numAcqClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -509,7 +509,7 @@ Partial Class W_DisposalGainLoss
         '
         'numAcqClosingDesc
         '
-        Me.numAcqClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAcqClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqClosingDesc.Enabled = False
         Me.numAcqClosingDesc.Location = New System.Drawing.Point(272, 29)
         Me.numAcqClosingDesc.Name = "numAcqClosingDesc"
@@ -519,7 +519,7 @@ Partial Class W_DisposalGainLoss
         '
         'numAcqClosingCode
         '
-        Me.numAcqClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.numAcqClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqClosingCode.Enabled = False
         Me.numAcqClosingCode.Location = New System.Drawing.Point(205, 29)
         Me.numAcqClosingCode.Name = "numAcqClosingCode"

@@ -706,7 +706,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtOCIEntry
         '
-        Me.txtOCIEntry.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtOCIEntry.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtOCIEntry.Location = New System.Drawing.Point(187, 229)
         Me.txtOCIEntry.MaxLength = 100
         Me.txtOCIEntry.Name = "txtOCIEntry"
@@ -715,7 +715,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtJournal
         '
-        Me.txtJournal.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtJournal.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtJournal.Location = New System.Drawing.Point(187, 202)
         Me.txtJournal.MaxLength = 100
         Me.txtJournal.Name = "txtJournal"
@@ -768,7 +768,7 @@ Partial Class W_DisposalGainLoss
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -777,7 +777,7 @@ Partial Class W_DisposalGainLoss
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -834,7 +834,7 @@ Partial Class W_DisposalGainLoss
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -843,7 +843,7 @@ Partial Class W_DisposalGainLoss
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Custom
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -860,7 +860,7 @@ Partial Class W_DisposalGainLoss
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -869,7 +869,7 @@ Partial Class W_DisposalGainLoss
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Standard
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing

@@ -315,7 +315,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtRemainRsltGainRemeasurement
         '
-        Me.txtRemainRsltGainRemeasurement.DataType = DrateTix.FMerge_TextBox.intDataType.Money
+        Me.txtRemainRsltGainRemeasurement.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemainRsltGainRemeasurement.Enabled = False
         Me.txtRemainRsltGainRemeasurement.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemainRsltGainRemeasurement.Location = New System.Drawing.Point(638, 181)
@@ -357,7 +357,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtOCIItem
         '
-        Me.txtOCIItem.DataType = DrateTix.FMerge_TextBox.intDataType.Money
+        Me.txtOCIItem.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtOCIItem.Enabled = False
         Me.txtOCIItem.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtOCIItem.Location = New System.Drawing.Point(638, 203)
@@ -420,7 +420,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtAcquisition
         '
-        Me.txtAcquisition.DataType = DrateTix.FMerge_TextBox.intDataType.Money
+        Me.txtAcquisition.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAcquisition.Enabled = False
         Me.txtAcquisition.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAcquisition.Location = New System.Drawing.Point(638, 93)
@@ -505,7 +505,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtDisposalGroup
         '
-        Me.txtDisposalGroup.DataType = DrateTix.FMerge_TextBox.intDataType.Money
+        Me.txtDisposalGroup.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisposalGroup.Enabled = False
         Me.txtDisposalGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDisposalGroup.Location = New System.Drawing.Point(638, 225)
@@ -517,7 +517,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtPostAcqReserveEquity
         '
-        Me.txtPostAcqReserveEquity.DataType = DrateTix.FMerge_TextBox.intDataType.Money
+        Me.txtPostAcqReserveEquity.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPostAcqReserveEquity.Enabled = False
         Me.txtPostAcqReserveEquity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPostAcqReserveEquity.Location = New System.Drawing.Point(638, 159)
@@ -529,7 +529,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtAmortised
         '
-        Me.txtAmortised.DataType = DrateTix.FMerge_TextBox.intDataType.Money
+        Me.txtAmortised.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAmortised.Enabled = False
         Me.txtAmortised.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAmortised.Location = New System.Drawing.Point(638, 115)
@@ -541,7 +541,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtRemeasurement
         '
-        Me.txtRemeasurement.DataType = DrateTix.FMerge_TextBox.intDataType.Money
+        Me.txtRemeasurement.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtRemeasurement.Enabled = False
         Me.txtRemeasurement.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRemeasurement.Location = New System.Drawing.Point(638, 137)
@@ -553,7 +553,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtDisposalCompany
         '
-        Me.txtDisposalCompany.DataType = DrateTix.FMerge_TextBox.intDataType.Money
+        Me.txtDisposalCompany.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisposalCompany.Enabled = False
         Me.txtDisposalCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDisposalCompany.Location = New System.Drawing.Point(638, 71)
@@ -565,7 +565,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtCostofInvestment
         '
-        Me.txtCostofInvestment.DataType = DrateTix.FMerge_TextBox.intDataType.Money
+        Me.txtCostofInvestment.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCostofInvestment.Enabled = False
         Me.txtCostofInvestment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCostofInvestment.Location = New System.Drawing.Point(638, 49)
@@ -577,7 +577,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtDisposalProceed
         '
-        Me.txtDisposalProceed.DataType = DrateTix.FMerge_TextBox.intDataType.Money
+        Me.txtDisposalProceed.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisposalProceed.Enabled = False
         Me.txtDisposalProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDisposalProceed.Location = New System.Drawing.Point(638, 27)
@@ -600,7 +600,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.Money
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(645, 402)
@@ -611,7 +611,7 @@ Partial Class W_DisposalGainLoss
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.Money
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(508, 402)
@@ -904,7 +904,7 @@ Partial Class W_DisposalGainLoss
         Me.cboMI_PL.assemblyName = Nothing
         Me.cboMI_PL.BackColor = System.Drawing.Color.Transparent
         Me.cboMI_PL.ConnectionString = Nothing
-        Me.cboMI_PL.DataType = DrateTix.FMerge_LookUp.intDataType.Chr
+        Me.cboMI_PL.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMI_PL.DecimalPoint = 0
         Me.cboMI_PL.IncludeField = Nothing
         Me.cboMI_PL.IncludeID = False
@@ -913,7 +913,7 @@ Partial Class W_DisposalGainLoss
         Me.cboMI_PL.MaxLength = Nothing
         Me.cboMI_PL.Name = "cboMI_PL"
         Me.cboMI_PL.OrderBy = Nothing
-        Me.cboMI_PL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Find
+        Me.cboMI_PL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMI_PL.ReturnValue = Nothing
         Me.cboMI_PL.RowsPerPage = 0
         Me.cboMI_PL.SetQuerry = Nothing

@@ -16,8 +16,8 @@ Partial Class W_DisposalGainLoss
         Me.lblMIPL.Size = New System.Drawing.Size(216, 13)
         Me.lblMIPL.TabIndex = 5
         Me.lblMIPL.Text = "Noncontrolling Interest (Income Statement)"
-        Me.numOCINCITotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numOCINCITotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numOCINCITotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOCINCITotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCINCITotal.DecimalPoint = 0
         Me.numOCINCITotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCINCITotal.Location = New System.Drawing.Point(639, 310)
@@ -27,8 +27,8 @@ Partial Class W_DisposalGainLoss
         Me.numOCINCITotal.TabIndex = 38
         Me.numOCINCITotal.Text = "0"
         Me.numOCINCITotal.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numOCITaxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOCITaxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCITaxTotal.DecimalPoint = 0
         Me.numOCITaxTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCITaxTotal.Location = New System.Drawing.Point(521, 310)
@@ -38,8 +38,8 @@ Partial Class W_DisposalGainLoss
         Me.numOCITaxTotal.TabIndex = 37
         Me.numOCITaxTotal.Text = "0"
         Me.numOCITaxTotal.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numOCIAmountTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOCIAmountTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCIAmountTotal.DecimalPoint = 0
         Me.numOCIAmountTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCIAmountTotal.Location = New System.Drawing.Point(341, 310)
@@ -56,8 +56,8 @@ Partial Class W_DisposalGainLoss
         Me.chkOverwrite.TabIndex = 4
         Me.chkOverwrite.Text = "Tick for manual input"
         Me.chkOverwrite.UseVisualStyleBackColor = True
-        Me.numOCIPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allowed
-        Me.numOCIPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numOCIPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numOCIPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCIPercentage.DecimalPoint = 13
         Me.numOCIPercentage.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCIPercentage.Location = New System.Drawing.Point(296, 43)
@@ -116,8 +116,8 @@ Partial Class W_DisposalGainLoss
         Me.lblNCI.TabIndex = 14
         Me.lblNCI.Text = "Noncontrolling " & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Interest"
         Me.lblNCI.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
-        Me.numOtherGoodwillNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numOtherGoodwillNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numOtherGoodwillNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOtherGoodwillNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwillNCI.DecimalPoint = 0
         Me.numOtherGoodwillNCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOtherGoodwillNCI.Location = New System.Drawing.Point(639, 282)
@@ -127,8 +127,8 @@ Partial Class W_DisposalGainLoss
         Me.numOtherGoodwillNCI.TabIndex = 34
         Me.numOtherGoodwillNCI.Text = "0"
         Me.numOtherGoodwillNCI.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numReserveNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numReserveNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numReserveNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numReserveNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserveNCI.DecimalPoint = 0
         Me.numReserveNCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numReserveNCI.Location = New System.Drawing.Point(639, 255)
@@ -138,8 +138,8 @@ Partial Class W_DisposalGainLoss
         Me.numReserveNCI.TabIndex = 27
         Me.numReserveNCI.Text = "0"
         Me.numReserveNCI.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numWriteOffNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numWriteOffNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numWriteOffNCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numWriteOffNCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOffNCI.DecimalPoint = 0
         Me.numWriteOffNCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numWriteOffNCI.Location = New System.Drawing.Point(639, 228)
@@ -156,8 +156,8 @@ Partial Class W_DisposalGainLoss
         Me.lblTax.TabIndex = 13
         Me.lblTax.Text = "Tax"
         Me.lblTax.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
-        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numOtherGoodwillTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOtherGoodwillTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwillTax.DecimalPoint = 0
         Me.numOtherGoodwillTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOtherGoodwillTax.Location = New System.Drawing.Point(521, 282)
@@ -166,8 +166,8 @@ Partial Class W_DisposalGainLoss
         Me.numOtherGoodwillTax.TabIndex = 33
         Me.numOtherGoodwillTax.Text = "0"
         Me.numOtherGoodwillTax.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numReserveTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numReserveTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserveTax.DecimalPoint = 0
         Me.numReserveTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numReserveTax.Location = New System.Drawing.Point(521, 255)
@@ -176,8 +176,8 @@ Partial Class W_DisposalGainLoss
         Me.numReserveTax.TabIndex = 26
         Me.numReserveTax.Text = "0"
         Me.numReserveTax.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numWriteOffTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numWriteOffTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOffTax.DecimalPoint = 0
         Me.numWriteOffTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numWriteOffTax.Location = New System.Drawing.Point(521, 228)
@@ -205,7 +205,7 @@ Partial Class W_DisposalGainLoss
         Me.cboOtherGoodwillOCISub.assemblyName = "ValsaNo"
         Me.cboOtherGoodwillOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwillOCISub.ConnectionString = Nothing
-        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwillOCISub.DecimalPoint = 0
         Me.cboOtherGoodwillOCISub.IncludeField = Nothing
         Me.cboOtherGoodwillOCISub.IncludeID = False
@@ -214,7 +214,7 @@ Partial Class W_DisposalGainLoss
         Me.cboOtherGoodwillOCISub.MaxLength = Nothing
         Me.cboOtherGoodwillOCISub.Name = "cboOtherGoodwillOCISub"
         Me.cboOtherGoodwillOCISub.OrderBy = Nothing
-        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Separated
+        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwillOCISub.ReturnValue = Nothing
         Me.cboOtherGoodwillOCISub.RowsPerPage = 0
         Me.cboOtherGoodwillOCISub.SetQuerry = Nothing
@@ -228,7 +228,7 @@ Partial Class W_DisposalGainLoss
         Me.cboReserveOCISub.assemblyName = "ValsaNo"
         Me.cboReserveOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboReserveOCISub.ConnectionString = Nothing
-        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserveOCISub.DecimalPoint = 0
         Me.cboReserveOCISub.IncludeField = Nothing
         Me.cboReserveOCISub.IncludeID = False
@@ -237,7 +237,7 @@ Partial Class W_DisposalGainLoss
         Me.cboReserveOCISub.MaxLength = Nothing
         Me.cboReserveOCISub.Name = "cboReserveOCISub"
         Me.cboReserveOCISub.OrderBy = Nothing
-        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Separated
+        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserveOCISub.ReturnValue = Nothing
         Me.cboReserveOCISub.RowsPerPage = 0
         Me.cboReserveOCISub.SetQuerry = Nothing
@@ -251,7 +251,7 @@ Partial Class W_DisposalGainLoss
         Me.cboWriteOffOCISub.assemblyName = "ValsaNo"
         Me.cboWriteOffOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboWriteOffOCISub.ConnectionString = Nothing
-        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboWriteOffOCISub.DecimalPoint = 0
         Me.cboWriteOffOCISub.IncludeField = Nothing
         Me.cboWriteOffOCISub.IncludeID = False
@@ -260,7 +260,7 @@ Partial Class W_DisposalGainLoss
         Me.cboWriteOffOCISub.MaxLength = Nothing
         Me.cboWriteOffOCISub.Name = "cboWriteOffOCISub"
         Me.cboWriteOffOCISub.OrderBy = Nothing
-        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Separated
+        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboWriteOffOCISub.ReturnValue = Nothing
         Me.cboWriteOffOCISub.RowsPerPage = 0
         Me.cboWriteOffOCISub.SetQuerry = Nothing
@@ -274,7 +274,7 @@ Partial Class W_DisposalGainLoss
         Me.cboOtherGoodwill.assemblyName = "ObreRix"
         Me.cboOtherGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwill.ConnectionString = Nothing
-        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwill.DecimalPoint = 0
         Me.cboOtherGoodwill.IncludeField = Nothing
         Me.cboOtherGoodwill.IncludeID = False
@@ -283,7 +283,7 @@ Partial Class W_DisposalGainLoss
         Me.cboOtherGoodwill.MaxLength = Nothing
         Me.cboOtherGoodwill.Name = "cboOtherGoodwill"
         Me.cboOtherGoodwill.OrderBy = Nothing
-        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Separated
+        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwill.ReturnValue = Nothing
         Me.cboOtherGoodwill.RowsPerPage = 0
         Me.cboOtherGoodwill.SetQuerry = Nothing
@@ -291,8 +291,8 @@ Partial Class W_DisposalGainLoss
         Me.cboOtherGoodwill.StarRankingField = Nothing
         Me.cboOtherGoodwill.TabIndex = 29
         Me.cboOtherGoodwill.WhereClause = Nothing
-        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numOtherGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOtherGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwill.DecimalPoint = 0
         Me.numOtherGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOtherGoodwill.Location = New System.Drawing.Point(341, 282)
@@ -301,8 +301,8 @@ Partial Class W_DisposalGainLoss
         Me.numOtherGoodwill.TabIndex = 31
         Me.numOtherGoodwill.Text = "0"
         Me.numOtherGoodwill.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserve.DecimalPoint = 0
         Me.numReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numReserve.Location = New System.Drawing.Point(341, 255)
@@ -311,8 +311,8 @@ Partial Class W_DisposalGainLoss
         Me.numReserve.TabIndex = 24
         Me.numReserve.Text = "0"
         Me.numReserve.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOff.DecimalPoint = 0
         Me.numWriteOff.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numWriteOff.Location = New System.Drawing.Point(341, 228)
@@ -327,7 +327,7 @@ Partial Class W_DisposalGainLoss
         Me.cboReserve.assemblyName = "ObreRix"
         Me.cboReserve.BackColor = System.Drawing.Color.Transparent
         Me.cboReserve.ConnectionString = Nothing
-        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserve.DecimalPoint = 0
         Me.cboReserve.IncludeField = Nothing
         Me.cboReserve.IncludeID = False
@@ -336,7 +336,7 @@ Partial Class W_DisposalGainLoss
         Me.cboReserve.MaxLength = Nothing
         Me.cboReserve.Name = "cboReserve"
         Me.cboReserve.OrderBy = Nothing
-        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Separated
+        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserve.ReturnValue = Nothing
         Me.cboReserve.RowsPerPage = 0
         Me.cboReserve.SetQuerry = Nothing
@@ -356,7 +356,7 @@ Partial Class W_DisposalGainLoss
         Me.cboGoodwill.assemblyName = "ObreRix"
         Me.cboGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboGoodwill.ConnectionString = Nothing
-        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGoodwill.DecimalPoint = 0
         Me.cboGoodwill.IncludeField = Nothing
         Me.cboGoodwill.IncludeID = False
@@ -365,7 +365,7 @@ Partial Class W_DisposalGainLoss
         Me.cboGoodwill.MaxLength = Nothing
         Me.cboGoodwill.Name = "cboGoodwill"
         Me.cboGoodwill.OrderBy = Nothing
-        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Separated
+        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGoodwill.ReturnValue = Nothing
         Me.cboGoodwill.RowsPerPage = 0
         Me.cboGoodwill.SetQuerry = Nothing
@@ -517,8 +517,8 @@ Partial Class W_DisposalGainLoss
         Me.Header1.Size = New System.Drawing.Size(980, 89)
         Me.Header1.TabIndex = 180
         Me.Header1.Title = ""
-        Me.numAvrClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allowed
-        Me.numAvrClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numAvrClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAvrClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAvrClosingRate.DecimalPoint = 7
         Me.numAvrClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAvrClosingRate.Location = New System.Drawing.Point(423, 29)
@@ -533,8 +533,8 @@ Partial Class W_DisposalGainLoss
         Me.btnRemainGainRecognised.TabIndex = 18
         Me.btnRemainGainRecognised.Text = "Update"
         Me.btnRemainGainRecognised.UseVisualStyleBackColor = True
-        Me.numRemainGainRecognised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allowed
-        Me.numRemainGainRecognised.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.numRemainGainRecognised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numRemainGainRecognised.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainGainRecognised.DecimalPoint = 0
         Me.numRemainGainRecognised.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainGainRecognised.Location = New System.Drawing.Point(448, 219)

@@ -561,7 +561,7 @@ Partial Class W_DisposalGainLoss
         Me.cboRemainRemeasureGainLoss.assemblyName = "ObreRix"
         Me.cboRemainRemeasureGainLoss.BackColor = System.Drawing.Color.Transparent
         Me.cboRemainRemeasureGainLoss.ConnectionString = Nothing
-        Me.cboRemainRemeasureGainLoss.DataType = DrateTix.FMerge_LookUp.intDataType.NoType
+        Me.cboRemainRemeasureGainLoss.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRemainRemeasureGainLoss.DecimalPoint = 0
         Me.cboRemainRemeasureGainLoss.IncludeField = Nothing
         Me.cboRemainRemeasureGainLoss.IncludeID = False
@@ -570,7 +570,7 @@ Partial Class W_DisposalGainLoss
         Me.cboRemainRemeasureGainLoss.MaxLength = Nothing
         Me.cboRemainRemeasureGainLoss.Name = "cboRemainRemeasureGainLoss"
         Me.cboRemainRemeasureGainLoss.OrderBy = Nothing
-        Me.cboRemainRemeasureGainLoss.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NoType
+        Me.cboRemainRemeasureGainLoss.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRemainRemeasureGainLoss.ReturnValue = Nothing
         Me.cboRemainRemeasureGainLoss.RowsPerPage = 0
         Me.cboRemainRemeasureGainLoss.SetQuerry = Nothing
@@ -626,8 +626,8 @@ Partial Class W_DisposalGainLoss
         '
         'numRemainTotalGainRemeasurementAmt
         '
-        Me.numRemainTotalGainRemeasurementAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.positive
-        Me.numRemainTotalGainRemeasurementAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalFormat
+        Me.numRemainTotalGainRemeasurementAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainTotalGainRemeasurementAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainTotalGainRemeasurementAmt.DecimalPoint = 0
         Me.numRemainTotalGainRemeasurementAmt.Enabled = False
         Me.numRemainTotalGainRemeasurementAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -641,8 +641,8 @@ Partial Class W_DisposalGainLoss
         '
         'numRemainTotalCarryAmt
         '
-        Me.numRemainTotalCarryAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.positive
-        Me.numRemainTotalCarryAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalFormat
+        Me.numRemainTotalCarryAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainTotalCarryAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainTotalCarryAmt.DecimalPoint = 0
         Me.numRemainTotalCarryAmt.Enabled = False
         Me.numRemainTotalCarryAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -656,8 +656,8 @@ Partial Class W_DisposalGainLoss
         '
         'numRemainPostAcqEquity
         '
-        Me.numRemainPostAcqEquity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.positive
-        Me.numRemainPostAcqEquity.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalFormat
+        Me.numRemainPostAcqEquity.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainPostAcqEquity.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainPostAcqEquity.DecimalPoint = 0
         Me.numRemainPostAcqEquity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainPostAcqEquity.Location = New System.Drawing.Point(448, 323)
@@ -669,8 +669,8 @@ Partial Class W_DisposalGainLoss
         '
         'numRemainGainRemeasurement
         '
-        Me.numRemainGainRemeasurement.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.positive
-        Me.numRemainGainRemeasurement.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalFormat
+        Me.numRemainGainRemeasurement.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainGainRemeasurement.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainGainRemeasurement.DecimalPoint = 0
         Me.numRemainGainRemeasurement.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainGainRemeasurement.Location = New System.Drawing.Point(448, 297)
@@ -682,8 +682,8 @@ Partial Class W_DisposalGainLoss
         '
         'numRemainImpairmentGoodwill
         '
-        Me.numRemainImpairmentGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.positive
-        Me.numRemainImpairmentGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalFormat
+        Me.numRemainImpairmentGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainImpairmentGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainImpairmentGoodwill.DecimalPoint = 0
         Me.numRemainImpairmentGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainImpairmentGoodwill.Location = New System.Drawing.Point(448, 271)
@@ -695,8 +695,8 @@ Partial Class W_DisposalGainLoss
         '
         'numRemainPostAcqReserve
         '
-        Me.numRemainPostAcqReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.positive
-        Me.numRemainPostAcqReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalFormat
+        Me.numRemainPostAcqReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainPostAcqReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainPostAcqReserve.DecimalPoint = 0
         Me.numRemainPostAcqReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainPostAcqReserve.Location = New System.Drawing.Point(448, 245)
@@ -708,8 +708,8 @@ Partial Class W_DisposalGainLoss
         '
         'numRemainCOI
         '
-        Me.numRemainCOI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negative
-        Me.numRemainCOI.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalFormat
+        Me.numRemainCOI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numRemainCOI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainCOI.DecimalPoint = 0
         Me.numRemainCOI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainCOI.Location = New System.Drawing.Point(448, 193)
@@ -721,8 +721,8 @@ Partial Class W_DisposalGainLoss
         '
         'numFairValueRemain
         '
-        Me.numFairValueRemain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.negative
-        Me.numFairValueRemain.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalFormat
+        Me.numFairValueRemain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numFairValueRemain.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numFairValueRemain.DecimalPoint = 0
         Me.numFairValueRemain.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numFairValueRemain.Location = New System.Drawing.Point(448, 141)
@@ -821,7 +821,7 @@ Partial Class W_DisposalGainLoss
         Me.cboInvestmentAssociates.assemblyName = "ObreRix"
         Me.cboInvestmentAssociates.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestmentAssociates.ConnectionString = Nothing
-        Me.cboInvestmentAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.NoType
+        Me.cboInvestmentAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestmentAssociates.DecimalPoint = 0
         Me.cboInvestmentAssociates.IncludeField = Nothing
         Me.cboInvestmentAssociates.IncludeID = False
@@ -830,7 +830,7 @@ Partial Class W_DisposalGainLoss
         Me.cboInvestmentAssociates.MaxLength = Nothing
         Me.cboInvestmentAssociates.Name = "cboInvestmentAssociates"
         Me.cboInvestmentAssociates.OrderBy = Nothing
-        Me.cboInvestmentAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.NoType
+        Me.cboInvestmentAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestmentAssociates.ReturnValue = Nothing
         Me.cboInvestmentAssociates.RowsPerPage = 0
         Me.cboInvestmentAssociates.SetQuerry = Nothing

@@ -174,7 +174,7 @@ Partial Class W_MIForeignExchangeReserve
         'txtMIBalance
         '
         Me.txtMIBalance.BackColor = System.Drawing.Color.White
-        Me.txtMIBalance.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtMIBalance.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtMIBalance.Enabled = False
         Me.txtMIBalance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtMIBalance.Location = New System.Drawing.Point(237, 401)
@@ -186,7 +186,7 @@ Partial Class W_MIForeignExchangeReserve
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(638, 376)
@@ -197,7 +197,7 @@ Partial Class W_MIForeignExchangeReserve
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(496, 376)
@@ -355,7 +355,7 @@ Partial Class W_MIForeignExchangeReserve
         Me.cboMI_BS.assemblyName = Nothing
         Me.cboMI_BS.BackColor = System.Drawing.Color.Transparent
         Me.cboMI_BS.ConnectionString = Nothing
-        Me.cboMI_BS.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboMI_BS.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMI_BS.DecimalPoint = 0
         Me.cboMI_BS.IncludeField = Nothing
         Me.cboMI_BS.IncludeID = False
@@ -364,7 +364,7 @@ Partial Class W_MIForeignExchangeReserve
         Me.cboMI_BS.MaxLength = Nothing
         Me.cboMI_BS.Name = "cboMI_BS"
         Me.cboMI_BS.OrderBy = Nothing
-        Me.cboMI_BS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ComboBox
+        Me.cboMI_BS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMI_BS.ReturnValue = Nothing
         Me.cboMI_BS.RowsPerPage = 0
         Me.cboMI_BS.SetQuerry = Nothing
@@ -519,7 +519,7 @@ Partial Class W_MIForeignExchangeReserve
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(196, 225)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -555,7 +555,7 @@ Partial Class W_MIForeignExchangeReserve
         Me.cboPercentageShareholding.assemblyName = "ObreRix"
         Me.cboPercentageShareholding.BackColor = System.Drawing.Color.Transparent
         Me.cboPercentageShareholding.ConnectionString = Nothing
-        Me.cboPercentageShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboPercentageShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPercentageShareholding.DecimalPoint = 0
         Me.cboPercentageShareholding.IncludeField = Nothing
         Me.cboPercentageShareholding.IncludeID = False
@@ -564,7 +564,7 @@ Partial Class W_MIForeignExchangeReserve
         Me.cboPercentageShareholding.MaxLength = Nothing
         Me.cboPercentageShareholding.Name = "cboPercentageShareholding"
         Me.cboPercentageShareholding.OrderBy = Nothing
-        Me.cboPercentageShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ComboBox
+        Me.cboPercentageShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPercentageShareholding.ReturnValue = Nothing
         Me.cboPercentageShareholding.RowsPerPage = 0
         Me.cboPercentageShareholding.SetQuerry = Nothing
@@ -581,7 +581,7 @@ Partial Class W_MIForeignExchangeReserve
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -590,7 +590,7 @@ Partial Class W_MIForeignExchangeReserve
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ComboBox
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -647,7 +647,7 @@ Partial Class W_MIForeignExchangeReserve
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -656,7 +656,7 @@ Partial Class W_MIForeignExchangeReserve
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ComboBoxLast
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -673,7 +673,7 @@ Partial Class W_MIForeignExchangeReserve
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Numeric
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -682,7 +682,7 @@ Partial Class W_MIForeignExchangeReserve
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.ComboBox
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing

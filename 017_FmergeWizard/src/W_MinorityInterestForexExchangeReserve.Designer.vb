@@ -532,7 +532,7 @@ Partial Class W_MinorityInterestForexExchangeReserve
         Me.cboExchangeReserve.MaxLength = Nothing
         Me.cboExchangeReserve.Name = "cboExchangeReserve"
         Me.cboExchangeReserve.OrderBy = Nothing
-        Me.cboExchangeReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.CompanyItem
+        Me.cboExchangeReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboExchangeReserve.ReturnValue = Nothing
         Me.cboExchangeReserve.RowsPerPage = 0
         Me.cboExchangeReserve.SetQuerry = Nothing
@@ -567,7 +567,7 @@ Partial Class W_MinorityInterestForexExchangeReserve
         Me.cboMinorityInterest.MaxLength = Nothing
         Me.cboMinorityInterest.Name = "cboMinorityInterest"
         Me.cboMinorityInterest.OrderBy = Nothing
-        Me.cboMinorityInterest.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.CompanyItem
+        Me.cboMinorityInterest.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMinorityInterest.ReturnValue = Nothing
         Me.cboMinorityInterest.RowsPerPage = 0
         Me.cboMinorityInterest.SetQuerry = Nothing
@@ -754,8 +754,8 @@ Partial Class W_MinorityInterestForexExchangeReserve
         '
         'numTBAvrRate
         '
-        Me.numTBAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.numTBAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numTBAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numTBAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTBAvrRate.DecimalPoint = 13
         Me.numTBAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numTBAvrRate.Location = New System.Drawing.Point(402, 54)
@@ -796,8 +796,8 @@ Partial Class W_MinorityInterestForexExchangeReserve
         '
         'numTBClosingRate
         '
-        Me.numTBClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.numTBClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numTBClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numTBClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTBClosingRate.DecimalPoint = 13
         Me.numTBClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numTBClosingRate.Location = New System.Drawing.Point(402, 32)
@@ -1025,8 +1025,8 @@ Partial Class W_MinorityInterestForexExchangeReserve
         '
         'numAddAvrRate
         '
-        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddAvrRate.Location = New System.Drawing.Point(406, 56)
@@ -1067,8 +1067,8 @@ Partial Class W_MinorityInterestForexExchangeReserve
         '
         'numAddClosingRate
         '
-        Me.numAddClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.numAddClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numAddClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAddClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddClosingRate.DecimalPoint = 13
         Me.numAddClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddClosingRate.Location = New System.Drawing.Point(406, 34)
@@ -1480,9 +1480,9 @@ Partial Class W_MinorityInterestForexExchangeReserve
         '
         'numShareholding
         '
-        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numShareholding.BackColor = System.Drawing.Color.White
-        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
         Me.numShareholding.Enabled = False
         Me.numShareholding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1692,9 +1692,9 @@ Partial Class W_MinorityInterestForexExchangeReserve
         '
         'numCost
         '
-        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numCost.BackColor = System.Drawing.Color.White
-        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 13
         Me.numCost.Enabled = False
         Me.numCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1728,9 +1728,9 @@ Partial Class W_MinorityInterestForexExchangeReserve
         '
         'numSharePurchase
         '
-        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numSharePurchase.BackColor = System.Drawing.Color.White
-        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharePurchase.DecimalPoint = 7
         Me.numSharePurchase.Enabled = False
         Me.numSharePurchase.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1754,9 +1754,9 @@ Partial Class W_MinorityInterestForexExchangeReserve
         '
         'numInvestmentCost
         '
-        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numInvestmentCost.BackColor = System.Drawing.Color.White
-        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
         Me.numInvestmentCost.Enabled = False
         Me.numInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1993,7 +1993,7 @@ Partial Class W_MinorityInterestForexExchangeReserve
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.CompanyItem
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -2059,7 +2059,7 @@ Partial Class W_MinorityInterestForexExchangeReserve
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.PeriodWithYear
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -2085,7 +2085,7 @@ Partial Class W_MinorityInterestForexExchangeReserve
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.CompanyItem
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -2465,8 +2465,8 @@ Partial Class W_MinorityInterestForexExchangeReserve
         '
         'numAcqRate
         '
-        Me.numAcqRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.numAcqRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numAcqRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAcqRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAcqRate.DecimalPoint = 7
         Me.numAcqRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAcqRate.Location = New System.Drawing.Point(406, 34)

@@ -299,7 +299,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         'txtNetAmount
         '
         Me.txtNetAmount.BackColor = System.Drawing.Color.White
-        Me.txtNetAmount.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Text
+        Me.txtNetAmount.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtNetAmount.Enabled = False
         Me.txtNetAmount.Location = New System.Drawing.Point(487, 353)
         Me.txtNetAmount.Name = "txtNetAmount"
@@ -320,7 +320,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         'txtGoodwill
         '
         Me.txtGoodwill.BackColor = System.Drawing.Color.White
-        Me.txtGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Text
+        Me.txtGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtGoodwill.Enabled = False
         Me.txtGoodwill.Location = New System.Drawing.Point(487, 326)
         Me.txtGoodwill.Name = "txtGoodwill"
@@ -359,7 +359,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         'txtInvestment
         '
         Me.txtInvestment.BackColor = System.Drawing.Color.White
-        Me.txtInvestment.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Text
+        Me.txtInvestment.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtInvestment.Enabled = False
         Me.txtInvestment.Location = New System.Drawing.Point(487, 40)
         Me.txtInvestment.Name = "txtInvestment"
@@ -582,8 +582,8 @@ Partial Class W_PiecemealAcquisitionGoodwill
         '
         'txtGoodwillEquityMI
         '
-        Me.txtGoodwillEquityMI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.PostiveOnly
-        Me.txtGoodwillEquityMI.DataType = DrateTix.FMerge_NumberBox.intDataType.DataType_Amount
+        Me.txtGoodwillEquityMI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtGoodwillEquityMI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtGoodwillEquityMI.DecimalPoint = 0
         Me.txtGoodwillEquityMI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtGoodwillEquityMI.Location = New System.Drawing.Point(426, 133)
@@ -790,7 +790,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         Me.cboMI.assemblyName = Nothing
         Me.cboMI.BackColor = System.Drawing.Color.Transparent
         Me.cboMI.ConnectionString = Nothing
-        Me.cboMI.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_Text
+        Me.cboMI.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMI.DecimalPoint = 0
         Me.cboMI.IncludeField = Nothing
         Me.cboMI.IncludeID = False
@@ -825,7 +825,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         Me.cboInvSub.assemblyName = Nothing
         Me.cboInvSub.BackColor = System.Drawing.Color.Transparent
         Me.cboInvSub.ConnectionString = Nothing
-        Me.cboInvSub.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_Text
+        Me.cboInvSub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvSub.DecimalPoint = 0
         Me.cboInvSub.IncludeField = Nothing
         Me.cboInvSub.IncludeID = False
@@ -851,7 +851,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         Me.cboGoodwill.assemblyName = Nothing
         Me.cboGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboGoodwill.ConnectionString = Nothing
-        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_Text
+        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGoodwill.DecimalPoint = 0
         Me.cboGoodwill.IncludeField = Nothing
         Me.cboGoodwill.IncludeID = False
@@ -1066,8 +1066,8 @@ Partial Class W_PiecemealAcquisitionGoodwill
         '
         'numAddAvrRate
         '
-        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DataType_Amount
+        Me.numAddAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAddAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddAvrRate.DecimalPoint = 13
         Me.numAddAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddAvrRate.Location = New System.Drawing.Point(403, 53)
@@ -1079,7 +1079,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         '
         'numAddAvrDesc
         '
-        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Text
+        Me.numAddAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrDesc.Enabled = False
         Me.numAddAvrDesc.Location = New System.Drawing.Point(252, 53)
         Me.numAddAvrDesc.Name = "numAddAvrDesc"
@@ -1089,7 +1089,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         '
         'numAddAvrCode
         '
-        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Text
+        Me.numAddAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddAvrCode.Enabled = False
         Me.numAddAvrCode.Location = New System.Drawing.Point(185, 53)
         Me.numAddAvrCode.Name = "numAddAvrCode"
@@ -1108,8 +1108,8 @@ Partial Class W_PiecemealAcquisitionGoodwill
         '
         'numAddClosingRate
         '
-        Me.numAddClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.numAddClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DataType_Amount
+        Me.numAddClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAddClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAddClosingRate.DecimalPoint = 13
         Me.numAddClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAddClosingRate.Location = New System.Drawing.Point(403, 31)
@@ -1121,7 +1121,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         '
         'numAddClosingDesc
         '
-        Me.numAddClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Text
+        Me.numAddClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddClosingDesc.Enabled = False
         Me.numAddClosingDesc.Location = New System.Drawing.Point(252, 31)
         Me.numAddClosingDesc.Name = "numAddClosingDesc"
@@ -1131,7 +1131,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         '
         'numAddClosingCode
         '
-        Me.numAddClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Text
+        Me.numAddClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAddClosingCode.Enabled = False
         Me.numAddClosingCode.Location = New System.Drawing.Point(185, 31)
         Me.numAddClosingCode.Name = "numAddClosingCode"
@@ -1521,9 +1521,9 @@ Partial Class W_PiecemealAcquisitionGoodwill
         '
         'numShareholding
         '
-        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numShareholding.BackColor = System.Drawing.Color.White
-        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.DataType_Amount
+        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
         Me.numShareholding.Enabled = False
         Me.numShareholding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1733,9 +1733,9 @@ Partial Class W_PiecemealAcquisitionGoodwill
         '
         'numCost
         '
-        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numCost.BackColor = System.Drawing.Color.White
-        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.DataType_Amount
+        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 13
         Me.numCost.Enabled = False
         Me.numCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1770,9 +1770,9 @@ Partial Class W_PiecemealAcquisitionGoodwill
         'numNoofshareP
         '
         Me.numNoofshareP.AcceptsReturn = True
-        Me.numNoofshareP.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numNoofshareP.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numNoofshareP.BackColor = System.Drawing.Color.White
-        Me.numNoofshareP.DataType = DrateTix.FMerge_NumberBox.intDataType.DataType_Amount
+        Me.numNoofshareP.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numNoofshareP.DecimalPoint = 7
         Me.numNoofshareP.Enabled = False
         Me.numNoofshareP.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1796,9 +1796,9 @@ Partial Class W_PiecemealAcquisitionGoodwill
         '
         'numInvestmentCost
         '
-        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
+        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numInvestmentCost.BackColor = System.Drawing.Color.White
-        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.DataType_Amount
+        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
         Me.numInvestmentCost.Enabled = False
         Me.numInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2011,7 +2011,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.DataType_Text
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(199, 194)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -2026,7 +2026,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_Text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -2062,7 +2062,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_Text
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -2071,7 +2071,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookupDataBySetQuerry
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -2118,7 +2118,7 @@ Partial Class W_PiecemealAcquisitionGoodwill
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.DataType_Text
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False

@@ -176,8 +176,8 @@ Partial Public Class W_PiecemealAssociatedDisposal
         '
         'numDisposalProceed
         '
-        Me.numDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Currency
+        Me.numDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDisposalProceed.DecimalPoint = 7
         Me.numDisposalProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDisposalProceed.Location = New System.Drawing.Point(550, 403)
@@ -198,9 +198,9 @@ Partial Public Class W_PiecemealAssociatedDisposal
         '
         'numCost2
         '
-        Me.numCost2.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive_Negative
+        Me.numCost2.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numCost2.BackColor = System.Drawing.Color.White
-        Me.numCost2.DataType = DrateTix.FMerge_NumberBox.intDataType.Currency
+        Me.numCost2.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost2.DecimalPoint = 7
         Me.numCost2.Enabled = False
         Me.numCost2.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -223,9 +223,9 @@ Partial Public Class W_PiecemealAssociatedDisposal
         '
         'numCost
         '
-        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive_Negative
+        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numCost.BackColor = System.Drawing.Color.White
-        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Currency
+        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 7
         Me.numCost.Enabled = False
         Me.numCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -316,9 +316,9 @@ Partial Public Class W_PiecemealAssociatedDisposal
         'numCostDisp
         '
         Me.numCostDisp.AcceptsReturn = True
-        Me.numCostDisp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive_Negative
+        Me.numCostDisp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numCostDisp.BackColor = System.Drawing.Color.White
-        Me.numCostDisp.DataType = DrateTix.FMerge_NumberBox.intDataType.Currency
+        Me.numCostDisp.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCostDisp.DecimalPoint = 7
         Me.numCostDisp.Enabled = False
         Me.numCostDisp.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -333,9 +333,9 @@ Partial Public Class W_PiecemealAssociatedDisposal
         'numShareDisp
         '
         Me.numShareDisp.AcceptsReturn = True
-        Me.numShareDisp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive_Negative
+        Me.numShareDisp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numShareDisp.BackColor = System.Drawing.Color.White
-        Me.numShareDisp.DataType = DrateTix.FMerge_NumberBox.intDataType.Currency
+        Me.numShareDisp.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareDisp.DecimalPoint = 7
         Me.numShareDisp.Enabled = False
         Me.numShareDisp.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -350,9 +350,9 @@ Partial Public Class W_PiecemealAssociatedDisposal
         'numNoofshareP
         '
         Me.numNoofshareP.AcceptsReturn = True
-        Me.numNoofshareP.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive_Negative
+        Me.numNoofshareP.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numNoofshareP.BackColor = System.Drawing.Color.White
-        Me.numNoofshareP.DataType = DrateTix.FMerge_NumberBox.intDataType.Currency
+        Me.numNoofshareP.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numNoofshareP.DecimalPoint = 7
         Me.numNoofshareP.Enabled = False
         Me.numNoofshareP.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -375,9 +375,9 @@ Partial Public Class W_PiecemealAssociatedDisposal
         '
         'numInvestmentCost
         '
-        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive_Negative
+        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numInvestmentCost.BackColor = System.Drawing.Color.White
-        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Currency
+        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
         Me.numInvestmentCost.Enabled = False
         Me.numInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -593,7 +593,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         '
         'txtOCIEntry
         '
-        Me.txtOCIEntry.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtOCIEntry.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtOCIEntry.Location = New System.Drawing.Point(179, 220)
         Me.txtOCIEntry.MaxLength = 100
         Me.txtOCIEntry.Name = "txtOCIEntry"
@@ -602,7 +602,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         '
         'txtJournal
         '
-        Me.txtJournal.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtJournal.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtJournal.Location = New System.Drawing.Point(179, 193)
         Me.txtJournal.MaxLength = 100
         Me.txtJournal.Name = "txtJournal"
@@ -655,7 +655,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -664,7 +664,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SytemDefined_Storeprocedure
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -721,7 +721,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -730,7 +730,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Straight_Querry
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -747,7 +747,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -756,7 +756,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SytemDefined_Storeprocedure
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing

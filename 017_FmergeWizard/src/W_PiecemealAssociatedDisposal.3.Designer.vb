@@ -204,7 +204,7 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'txtResultOCI
         '
-        Me.txtResultOCI.DataType = DrateTix.FMerge_TextBox.intDataType.AllowFloat
+        Me.txtResultOCI.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtResultOCI.Enabled = False
         Me.txtResultOCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtResultOCI.Location = New System.Drawing.Point(522, 125)
@@ -235,7 +235,7 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'txtAcquisition
         '
-        Me.txtAcquisition.DataType = DrateTix.FMerge_TextBox.intDataType.AllowFloat
+        Me.txtAcquisition.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAcquisition.Enabled = False
         Me.txtAcquisition.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAcquisition.Location = New System.Drawing.Point(522, 101)
@@ -287,7 +287,7 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'txtDisposalGroup
         '
-        Me.txtDisposalGroup.DataType = DrateTix.FMerge_TextBox.intDataType.AllowFloat
+        Me.txtDisposalGroup.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisposalGroup.Enabled = False
         Me.txtDisposalGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDisposalGroup.Location = New System.Drawing.Point(522, 149)
@@ -299,7 +299,7 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'txtDisposalCompany
         '
-        Me.txtDisposalCompany.DataType = DrateTix.FMerge_TextBox.intDataType.AllowFloat
+        Me.txtDisposalCompany.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisposalCompany.Enabled = False
         Me.txtDisposalCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDisposalCompany.Location = New System.Drawing.Point(522, 77)
@@ -311,7 +311,7 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'txtCostofInvestment
         '
-        Me.txtCostofInvestment.DataType = DrateTix.FMerge_TextBox.intDataType.AllowFloat
+        Me.txtCostofInvestment.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCostofInvestment.Enabled = False
         Me.txtCostofInvestment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCostofInvestment.Location = New System.Drawing.Point(522, 53)
@@ -323,7 +323,7 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'txtDisposalProceed
         '
-        Me.txtDisposalProceed.DataType = DrateTix.FMerge_TextBox.intDataType.AllowFloat
+        Me.txtDisposalProceed.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisposalProceed.Enabled = False
         Me.txtDisposalProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDisposalProceed.Location = New System.Drawing.Point(522, 29)
@@ -547,8 +547,8 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'numOCITaxTotal
         '
-        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllowNegative
-        Me.numOCITaxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.AllowNumericWithComma
+        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOCITaxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCITaxTotal.DecimalPoint = 0
         Me.numOCITaxTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCITaxTotal.Location = New System.Drawing.Point(474, 289)
@@ -561,8 +561,8 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'numOCIAmountTotal
         '
-        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllowNegative
-        Me.numOCIAmountTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.AllowNumericWithComma
+        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOCIAmountTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCIAmountTotal.DecimalPoint = 0
         Me.numOCIAmountTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCIAmountTotal.Location = New System.Drawing.Point(341, 289)
@@ -621,8 +621,8 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'numOtherGoodwillTax
         '
-        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllowNegative
-        Me.numOtherGoodwillTax.DataType = DrateTix.FMerge_NumberBox.intDataType.AllowNumericWithComma
+        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOtherGoodwillTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwillTax.DecimalPoint = 0
         Me.numOtherGoodwillTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOtherGoodwillTax.Location = New System.Drawing.Point(474, 262)
@@ -634,8 +634,8 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'numReserveTax
         '
-        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllowNegative
-        Me.numReserveTax.DataType = DrateTix.FMerge_NumberBox.intDataType.AllowNumericWithComma
+        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numReserveTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserveTax.DecimalPoint = 0
         Me.numReserveTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numReserveTax.Location = New System.Drawing.Point(474, 235)
@@ -647,8 +647,8 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'numWriteOffTax
         '
-        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllowNegative
-        Me.numWriteOffTax.DataType = DrateTix.FMerge_NumberBox.intDataType.AllowNumericWithComma
+        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numWriteOffTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOffTax.DecimalPoint = 0
         Me.numWriteOffTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numWriteOffTax.Location = New System.Drawing.Point(474, 208)
@@ -685,7 +685,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboOtherGoodwillOCISub.assemblyName = "ValsaNo"
         Me.cboOtherGoodwillOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwillOCISub.ConnectionString = Nothing
-        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.AllowLetter
+        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwillOCISub.DecimalPoint = 0
         Me.cboOtherGoodwillOCISub.IncludeField = Nothing
         Me.cboOtherGoodwillOCISub.IncludeID = False
@@ -694,7 +694,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboOtherGoodwillOCISub.MaxLength = Nothing
         Me.cboOtherGoodwillOCISub.Name = "cboOtherGoodwillOCISub"
         Me.cboOtherGoodwillOCISub.OrderBy = Nothing
-        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwillOCISub.ReturnValue = Nothing
         Me.cboOtherGoodwillOCISub.RowsPerPage = 0
         Me.cboOtherGoodwillOCISub.SetQuerry = Nothing
@@ -711,7 +711,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboReserveOCISub.assemblyName = "ValsaNo"
         Me.cboReserveOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboReserveOCISub.ConnectionString = Nothing
-        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.AllowLetter
+        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserveOCISub.DecimalPoint = 0
         Me.cboReserveOCISub.IncludeField = Nothing
         Me.cboReserveOCISub.IncludeID = False
@@ -720,7 +720,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboReserveOCISub.MaxLength = Nothing
         Me.cboReserveOCISub.Name = "cboReserveOCISub"
         Me.cboReserveOCISub.OrderBy = Nothing
-        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserveOCISub.ReturnValue = Nothing
         Me.cboReserveOCISub.RowsPerPage = 0
         Me.cboReserveOCISub.SetQuerry = Nothing
@@ -737,7 +737,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboWriteOffOCISub.assemblyName = "ValsaNo"
         Me.cboWriteOffOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboWriteOffOCISub.ConnectionString = Nothing
-        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.AllowLetter
+        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboWriteOffOCISub.DecimalPoint = 0
         Me.cboWriteOffOCISub.IncludeField = Nothing
         Me.cboWriteOffOCISub.IncludeID = False
@@ -746,7 +746,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboWriteOffOCISub.MaxLength = Nothing
         Me.cboWriteOffOCISub.Name = "cboWriteOffOCISub"
         Me.cboWriteOffOCISub.OrderBy = Nothing
-        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboWriteOffOCISub.ReturnValue = Nothing
         Me.cboWriteOffOCISub.RowsPerPage = 0
         Me.cboWriteOffOCISub.SetQuerry = Nothing
@@ -763,7 +763,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboOtherGoodwill.assemblyName = "ObreRix"
         Me.cboOtherGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwill.ConnectionString = Nothing
-        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.AllowLetter
+        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwill.DecimalPoint = 0
         Me.cboOtherGoodwill.IncludeField = Nothing
         Me.cboOtherGoodwill.IncludeID = False
@@ -772,7 +772,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboOtherGoodwill.MaxLength = Nothing
         Me.cboOtherGoodwill.Name = "cboOtherGoodwill"
         Me.cboOtherGoodwill.OrderBy = Nothing
-        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwill.ReturnValue = Nothing
         Me.cboOtherGoodwill.RowsPerPage = 0
         Me.cboOtherGoodwill.SetQuerry = Nothing
@@ -783,8 +783,8 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'numOtherGoodwill
         '
-        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllowNegative
-        Me.numOtherGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.AllowNumericWithComma
+        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOtherGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwill.DecimalPoint = 0
         Me.numOtherGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOtherGoodwill.Location = New System.Drawing.Point(341, 262)
@@ -796,8 +796,8 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'numReserve
         '
-        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllowNegative
-        Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.AllowNumericWithComma
+        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserve.DecimalPoint = 0
         Me.numReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numReserve.Location = New System.Drawing.Point(341, 235)
@@ -809,8 +809,8 @@ Partial Class W_PiecemealAssociatedDisposal
         '
         'numWriteOff
         '
-        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllowNegative
-        Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.AllowNumericWithComma
+        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOff.DecimalPoint = 0
         Me.numWriteOff.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numWriteOff.Location = New System.Drawing.Point(341, 208)
@@ -828,7 +828,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboReserve.assemblyName = "ObreRix"
         Me.cboReserve.BackColor = System.Drawing.Color.Transparent
         Me.cboReserve.ConnectionString = Nothing
-        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.AllowLetter
+        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserve.DecimalPoint = 0
         Me.cboReserve.IncludeField = Nothing
         Me.cboReserve.IncludeID = False
@@ -837,7 +837,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboReserve.MaxLength = Nothing
         Me.cboReserve.Name = "cboReserve"
         Me.cboReserve.OrderBy = Nothing
-        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserve.ReturnValue = Nothing
         Me.cboReserve.RowsPerPage = 0
         Me.cboReserve.SetQuerry = Nothing
@@ -863,7 +863,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboGoodwill.assemblyName = "ObreRix"
         Me.cboGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboGoodwill.ConnectionString = Nothing
-        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.AllowLetter
+        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGoodwill.DecimalPoint = 0
         Me.cboGoodwill.IncludeField = Nothing
         Me.cboGoodwill.IncludeID = False
@@ -872,7 +872,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboGoodwill.MaxLength = Nothing
         Me.cboGoodwill.Name = "cboGoodwill"
         Me.cboGoodwill.OrderBy = Nothing
-        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGoodwill.ReturnValue = Nothing
         Me.cboGoodwill.RowsPerPage = 0
         Me.cboGoodwill.SetQuerry = Nothing

@@ -202,7 +202,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboTaxCOA.assemblyName = Nothing
         Me.cboTaxCOA.BackColor = System.Drawing.Color.Transparent
         Me.cboTaxCOA.ConnectionString = Nothing
-        Me.cboTaxCOA.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboTaxCOA.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTaxCOA.DecimalPoint = 0
         Me.cboTaxCOA.IncludeField = Nothing
         Me.cboTaxCOA.IncludeID = False
@@ -211,7 +211,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboTaxCOA.MaxLength = Nothing
         Me.cboTaxCOA.Name = "cboTaxCOA"
         Me.cboTaxCOA.OrderBy = Nothing
-        Me.cboTaxCOA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboTaxCOA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTaxCOA.ReturnValue = Nothing
         Me.cboTaxCOA.RowsPerPage = 0
         Me.cboTaxCOA.SetQuerry = Nothing
@@ -243,7 +243,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboPnlCOA.assemblyName = Nothing
         Me.cboPnlCOA.BackColor = System.Drawing.Color.Transparent
         Me.cboPnlCOA.ConnectionString = Nothing
-        Me.cboPnlCOA.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboPnlCOA.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPnlCOA.DecimalPoint = 0
         Me.cboPnlCOA.IncludeField = Nothing
         Me.cboPnlCOA.IncludeID = False
@@ -252,7 +252,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboPnlCOA.MaxLength = Nothing
         Me.cboPnlCOA.Name = "cboPnlCOA"
         Me.cboPnlCOA.OrderBy = Nothing
-        Me.cboPnlCOA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboPnlCOA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPnlCOA.ReturnValue = Nothing
         Me.cboPnlCOA.RowsPerPage = 0
         Me.cboPnlCOA.SetQuerry = Nothing
@@ -272,7 +272,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboInvestmentCOA.assemblyName = Nothing
         Me.cboInvestmentCOA.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestmentCOA.ConnectionString = Nothing
-        Me.cboInvestmentCOA.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboInvestmentCOA.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestmentCOA.DecimalPoint = 0
         Me.cboInvestmentCOA.IncludeField = Nothing
         Me.cboInvestmentCOA.IncludeID = False
@@ -281,7 +281,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboInvestmentCOA.MaxLength = Nothing
         Me.cboInvestmentCOA.Name = "cboInvestmentCOA"
         Me.cboInvestmentCOA.OrderBy = Nothing
-        Me.cboInvestmentCOA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboInvestmentCOA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestmentCOA.ReturnValue = Nothing
         Me.cboInvestmentCOA.RowsPerPage = 0
         Me.cboInvestmentCOA.SetQuerry = Nothing
@@ -497,7 +497,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboGain.assemblyName = Nothing
         Me.cboGain.BackColor = System.Drawing.Color.Transparent
         Me.cboGain.ConnectionString = Nothing
-        Me.cboGain.DataType = DrateTix.FMerge_LookUp.intDataType.None
+        Me.cboGain.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGain.DecimalPoint = 0
         Me.cboGain.IncludeField = Nothing
         Me.cboGain.IncludeID = False
@@ -506,7 +506,7 @@ Partial Class W_PiecemealAssociatedDisposal
         Me.cboGain.MaxLength = Nothing
         Me.cboGain.Name = "cboGain"
         Me.cboGain.OrderBy = Nothing
-        Me.cboGain.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.None
+        Me.cboGain.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGain.ReturnValue = Nothing
         Me.cboGain.RowsPerPage = 0
         Me.cboGain.SetQuerry = Nothing

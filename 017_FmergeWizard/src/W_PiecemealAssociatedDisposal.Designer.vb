@@ -390,7 +390,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Me.lblFilterAggregateCode3.TabIndex = 7
         Me.lblFilterAggregateCode3.Text = "To include journal if Aggregate Code 2 is"
         'txtAggregateCode3
-        Me.txtAggregateCode3.DataType = DrateTix.FMerge_TextBox.intDataType.IsText
+        Me.txtAggregateCode3.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode3.Location = New System.Drawing.Point(221, 132)
         Me.txtAggregateCode3.Name = "txtAggregateCode3"
         Me.txtAggregateCode3.Size = New System.Drawing.Size(195, 21)
@@ -411,7 +411,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Me.lblFilterAggregateCode2.TabIndex = 5
         Me.lblFilterAggregateCode2.Text = "To include journal if Aggregate Code 2 is"
         'txtAggregateCode2
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.IsText
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(221, 105)
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
         Me.txtAggregateCode2.Size = New System.Drawing.Size(195, 21)
@@ -761,7 +761,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Me.Label60.TabIndex = 5
         Me.Label60.Text = "Aggregate Code 2"
         'txtAggregateCode
-        Me.txtAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.IsText
+        Me.txtAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode.Location = New System.Drawing.Point(109, 118)
         Me.txtAggregateCode.Name = "txtAggregateCode"
         Me.txtAggregateCode.Size = New System.Drawing.Size(195, 21)

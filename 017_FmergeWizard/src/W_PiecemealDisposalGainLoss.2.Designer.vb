@@ -105,7 +105,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'txtAmortised
         '
-        Me.txtAmortised.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.txtAmortised.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAmortised.Enabled = False
         Me.txtAmortised.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAmortised.Location = New System.Drawing.Point(515, 1)
@@ -117,7 +117,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'txtDisposalGroup
         '
-        Me.txtDisposalGroup.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.txtDisposalGroup.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisposalGroup.Enabled = False
         Me.txtDisposalGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDisposalGroup.Location = New System.Drawing.Point(515, 27)
@@ -159,7 +159,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'txtAcquisition
         '
-        Me.txtAcquisition.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.txtAcquisition.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAcquisition.Enabled = False
         Me.txtAcquisition.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAcquisition.Location = New System.Drawing.Point(521, 103)
@@ -201,7 +201,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'txtDisposalCompany
         '
-        Me.txtDisposalCompany.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.txtDisposalCompany.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisposalCompany.Enabled = False
         Me.txtDisposalCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDisposalCompany.Location = New System.Drawing.Point(521, 77)
@@ -213,7 +213,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'txtCostofInvestment
         '
-        Me.txtCostofInvestment.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.txtCostofInvestment.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCostofInvestment.Enabled = False
         Me.txtCostofInvestment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCostofInvestment.Location = New System.Drawing.Point(521, 51)
@@ -225,7 +225,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'txtDisposalProceed
         '
-        Me.txtDisposalProceed.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.txtDisposalProceed.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisposalProceed.Enabled = False
         Me.txtDisposalProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDisposalProceed.Location = New System.Drawing.Point(521, 25)
@@ -259,7 +259,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(635, 400)
@@ -270,7 +270,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(493, 400)
@@ -323,7 +323,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'txtEquityResultRemeasureGainLoss
         '
-        Me.txtEquityResultRemeasureGainLoss.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.txtEquityResultRemeasureGainLoss.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEquityResultRemeasureGainLoss.Enabled = False
         Me.txtEquityResultRemeasureGainLoss.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtEquityResultRemeasureGainLoss.Location = New System.Drawing.Point(515, 26)
@@ -345,7 +345,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'txtEquityResultGoodwill
         '
-        Me.txtEquityResultGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.txtEquityResultGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtEquityResultGoodwill.Enabled = False
         Me.txtEquityResultGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtEquityResultGoodwill.Location = New System.Drawing.Point(515, 1)
@@ -357,7 +357,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'txtAcceretion
         '
-        Me.txtAcceretion.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.txtAcceretion.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAcceretion.Enabled = False
         Me.txtAcceretion.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAcceretion.Location = New System.Drawing.Point(515, 52)
@@ -567,8 +567,8 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numDispAvrRate
         '
-        Me.numDispAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numDispAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Normal
+        Me.numDispAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numDispAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDispAvrRate.DecimalPoint = 13
         Me.numDispAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDispAvrRate.Location = New System.Drawing.Point(426, 56)
@@ -580,7 +580,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numDispAvrDesc
         '
-        Me.numDispAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.numDispAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispAvrDesc.Enabled = False
         Me.numDispAvrDesc.Location = New System.Drawing.Point(275, 56)
         Me.numDispAvrDesc.Name = "numDispAvrDesc"
@@ -590,7 +590,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numDispAvrCode
         '
-        Me.numDispAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.numDispAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispAvrCode.Enabled = False
         Me.numDispAvrCode.Location = New System.Drawing.Point(208, 56)
         Me.numDispAvrCode.Name = "numDispAvrCode"
@@ -609,8 +609,8 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numDispClosingRate
         '
-        Me.numDispClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numDispClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Normal
+        Me.numDispClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numDispClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDispClosingRate.DecimalPoint = 13
         Me.numDispClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDispClosingRate.Location = New System.Drawing.Point(426, 33)
@@ -622,7 +622,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numDispClosingDesc
         '
-        Me.numDispClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.numDispClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispClosingDesc.Enabled = False
         Me.numDispClosingDesc.Location = New System.Drawing.Point(275, 33)
         Me.numDispClosingDesc.Name = "numDispClosingDesc"
@@ -632,7 +632,7 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numDispClosingCode
         '
-        Me.numDispClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.Accounting
+        Me.numDispClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispClosingCode.Enabled = False
         Me.numDispClosingCode.Location = New System.Drawing.Point(208, 33)
         Me.numDispClosingCode.Name = "numDispClosingCode"
@@ -845,8 +845,8 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numDisposalProceed
         '
-        Me.numDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Normal
+        Me.numDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDisposalProceed.DecimalPoint = 7
         Me.numDisposalProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDisposalProceed.Location = New System.Drawing.Point(555, 400)

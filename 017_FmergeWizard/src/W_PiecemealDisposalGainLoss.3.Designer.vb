@@ -158,8 +158,8 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numAcqAvrRate
         '
-        Me.numAcqAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Disallow
-        Me.numAcqAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numAcqAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numAcqAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAcqAvrRate.DecimalPoint = 13
         Me.numAcqAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAcqAvrRate.Location = New System.Drawing.Point(426, 57)
@@ -200,8 +200,8 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numAcqClosingRate
         '
-        Me.numAcqClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Disallow
-        Me.numAcqClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numAcqClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numAcqClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAcqClosingRate.DecimalPoint = 13
         Me.numAcqClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAcqClosingRate.Location = New System.Drawing.Point(426, 34)
@@ -647,9 +647,9 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numShareholding
         '
-        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Disallow
+        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numShareholding.BackColor = System.Drawing.Color.White
-        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
         Me.numShareholding.Enabled = False
         Me.numShareholding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -870,9 +870,9 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numCost
         '
-        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numCost.BackColor = System.Drawing.Color.White
-        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 7
         Me.numCost.Enabled = False
         Me.numCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -905,9 +905,9 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numSharePurchase
         '
-        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numSharePurchase.BackColor = System.Drawing.Color.White
-        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharePurchase.DecimalPoint = 7
         Me.numSharePurchase.Enabled = False
         Me.numSharePurchase.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -930,9 +930,9 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numInvestmentCost
         '
-        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numInvestmentCost.BackColor = System.Drawing.Color.White
-        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
         Me.numInvestmentCost.Enabled = False
         Me.numInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

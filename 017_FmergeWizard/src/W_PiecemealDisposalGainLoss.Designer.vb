@@ -409,8 +409,8 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numAmortised
         '
-        Me.numAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.yes
-        Me.numAmortised.DataType = DrateTix.FMerge_NumberBox.intDataType.C
+        Me.numAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAmortised.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAmortised.DecimalPoint = 0
         Me.numAmortised.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAmortised.Location = New System.Drawing.Point(452, 38)
@@ -466,7 +466,7 @@ Partial Class W_PiecemealDisposalGainLoss
         Me.cboOtherIncome.assemblyName = "ObreRix"
         Me.cboOtherIncome.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherIncome.ConnectionString = Nothing
-        Me.cboOtherIncome.DataType = DrateTix.FMerge_LookUp.intDataType.C
+        Me.cboOtherIncome.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherIncome.DecimalPoint = 0
         Me.cboOtherIncome.IncludeField = Nothing
         Me.cboOtherIncome.IncludeID = False
@@ -475,7 +475,7 @@ Partial Class W_PiecemealDisposalGainLoss
         Me.cboOtherIncome.MaxLength = Nothing
         Me.cboOtherIncome.Name = "cboOtherIncome"
         Me.cboOtherIncome.OrderBy = Nothing
-        Me.cboOtherIncome.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SP
+        Me.cboOtherIncome.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboOtherIncome.ReturnValue = Nothing
         Me.cboOtherIncome.RowsPerPage = 0
         Me.cboOtherIncome.SetQuerry = Nothing
@@ -550,8 +550,8 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numGoodwillImpairmentAmt
         '
-        Me.numGoodwillImpairmentAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.no
-        Me.numGoodwillImpairmentAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.C
+        Me.numGoodwillImpairmentAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numGoodwillImpairmentAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numGoodwillImpairmentAmt.DecimalPoint = 0
         Me.numGoodwillImpairmentAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numGoodwillImpairmentAmt.Location = New System.Drawing.Point(327, 85)
@@ -563,8 +563,8 @@ Partial Class W_PiecemealDisposalGainLoss
         '
         'numRemeasureGainLossAmt
         '
-        Me.numRemeasureGainLossAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.no
-        Me.numRemeasureGainLossAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.C
+        Me.numRemeasureGainLossAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemeasureGainLossAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemeasureGainLossAmt.DecimalPoint = 0
         Me.numRemeasureGainLossAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemeasureGainLossAmt.Location = New System.Drawing.Point(327, 169)
@@ -582,7 +582,7 @@ Partial Class W_PiecemealDisposalGainLoss
         Me.cboInvestmentSubsi.assemblyName = "ObreRix"
         Me.cboInvestmentSubsi.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestmentSubsi.ConnectionString = Nothing
-        Me.cboInvestmentSubsi.DataType = DrateTix.FMerge_LookUp.intDataType.C
+        Me.cboInvestmentSubsi.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestmentSubsi.DecimalPoint = 0
         Me.cboInvestmentSubsi.IncludeField = Nothing
         Me.cboInvestmentSubsi.IncludeID = False
@@ -591,7 +591,7 @@ Partial Class W_PiecemealDisposalGainLoss
         Me.cboInvestmentSubsi.MaxLength = Nothing
         Me.cboInvestmentSubsi.Name = "cboInvestmentSubsi"
         Me.cboInvestmentSubsi.OrderBy = Nothing
-        Me.cboInvestmentSubsi.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SP
+        Me.cboInvestmentSubsi.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboInvestmentSubsi.ReturnValue = Nothing
         Me.cboInvestmentSubsi.RowsPerPage = 0
         Me.cboInvestmentSubsi.SetQuerry = Nothing
@@ -638,7 +638,7 @@ Partial Class W_PiecemealDisposalGainLoss
         Me.cboOtherGoodwill.assemblyName = "ObreRix"
         Me.cboOtherGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwill.ConnectionString = Nothing
-        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.C
+        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwill.DecimalPoint = 0
         Me.cboOtherGoodwill.IncludeField = Nothing
         Me.cboOtherGoodwill.IncludeID = False
@@ -647,7 +647,7 @@ Partial Class W_PiecemealDisposalGainLoss
         Me.cboOtherGoodwill.MaxLength = Nothing
         Me.cboOtherGoodwill.Name = "cboOtherGoodwill"
         Me.cboOtherGoodwill.OrderBy = Nothing
-        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SP
+        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.StoredProcedure
         Me.cboOtherGoodwill.ReturnValue = Nothing
         Me.cboOtherGoodwill.RowsPerPage = 0
         Me.cboOtherGoodwill.SetQuerry = Nothing

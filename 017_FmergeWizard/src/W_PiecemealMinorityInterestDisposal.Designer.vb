@@ -284,7 +284,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         'numGoodwillImpairmentAmt
         '
         Me.numGoodwillImpairmentAmt.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numGoodwillImpairmentAmt.DataType = DrateTix.FMerge_NumberBox.intDataType._numeric
+        Me.numGoodwillImpairmentAmt.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numGoodwillImpairmentAmt.DecimalPoint = 7
         Me.numGoodwillImpairmentAmt.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numGoodwillImpairmentAmt.Location = New System.Drawing.Point(327, 64)
@@ -302,7 +302,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         Me.cboOtherGoodwill.assemblyName = "ObreRix"
         Me.cboOtherGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwill.ConnectionString = Nothing
-        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType._string
+        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwill.DecimalPoint = 0
         Me.cboOtherGoodwill.IncludeField = Nothing
         Me.cboOtherGoodwill.IncludeID = False
@@ -311,7 +311,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         Me.cboOtherGoodwill.MaxLength = Nothing
         Me.cboOtherGoodwill.Name = "cboOtherGoodwill"
         Me.cboOtherGoodwill.OrderBy = Nothing
-        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL
+        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwill.ReturnValue = Nothing
         Me.cboOtherGoodwill.RowsPerPage = 0
         Me.cboOtherGoodwill.SetQuerry = Nothing
@@ -375,7 +375,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         Me.cboMinorityInterest.assemblyName = "ObreRix"
         Me.cboMinorityInterest.BackColor = System.Drawing.Color.Transparent
         Me.cboMinorityInterest.ConnectionString = Nothing
-        Me.cboMinorityInterest.DataType = DrateTix.FMerge_LookUp.intDataType._string
+        Me.cboMinorityInterest.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboMinorityInterest.DecimalPoint = 0
         Me.cboMinorityInterest.IncludeField = Nothing
         Me.cboMinorityInterest.IncludeID = False
@@ -384,7 +384,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         Me.cboMinorityInterest.MaxLength = Nothing
         Me.cboMinorityInterest.Name = "cboMinorityInterest"
         Me.cboMinorityInterest.OrderBy = Nothing
-        Me.cboMinorityInterest.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL
+        Me.cboMinorityInterest.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboMinorityInterest.ReturnValue = Nothing
         Me.cboMinorityInterest.RowsPerPage = 0
         Me.cboMinorityInterest.SetQuerry = Nothing
@@ -561,7 +561,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         'numDispAvrRate
         '
         Me.numDispAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numDispAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType._numeric
+        Me.numDispAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDispAvrRate.DecimalPoint = 13
         Me.numDispAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDispAvrRate.Location = New System.Drawing.Point(416, 55)
@@ -573,7 +573,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         '
         'numDispAvrDesc
         '
-        Me.numDispAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.numDispAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispAvrDesc.Enabled = False
         Me.numDispAvrDesc.Location = New System.Drawing.Point(265, 55)
         Me.numDispAvrDesc.Name = "numDispAvrDesc"
@@ -583,7 +583,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         '
         'numDispAvrCode
         '
-        Me.numDispAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.numDispAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispAvrCode.Enabled = False
         Me.numDispAvrCode.Location = New System.Drawing.Point(198, 55)
         Me.numDispAvrCode.Name = "numDispAvrCode"
@@ -603,7 +603,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         'numDispClosingRate
         '
         Me.numDispClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numDispClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType._numeric
+        Me.numDispClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDispClosingRate.DecimalPoint = 13
         Me.numDispClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDispClosingRate.Location = New System.Drawing.Point(416, 31)
@@ -615,7 +615,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         '
         'numDispClosingDesc
         '
-        Me.numDispClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.numDispClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispClosingDesc.Enabled = False
         Me.numDispClosingDesc.Location = New System.Drawing.Point(265, 31)
         Me.numDispClosingDesc.Name = "numDispClosingDesc"
@@ -625,7 +625,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         '
         'numDispClosingCode
         '
-        Me.numDispClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.numDispClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispClosingCode.Enabled = False
         Me.numDispClosingCode.Location = New System.Drawing.Point(198, 31)
         Me.numDispClosingCode.Name = "numDispClosingCode"
@@ -1004,7 +1004,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         '
         Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numShareholding.BackColor = System.Drawing.Color.White
-        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType._numeric
+        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
         Me.numShareholding.Enabled = False
         Me.numShareholding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1216,7 +1216,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         '
         Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numCost.BackColor = System.Drawing.Color.White
-        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType._numeric
+        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 7
         Me.numCost.Enabled = False
         Me.numCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1253,7 +1253,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         '
         Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numSharePurchase.BackColor = System.Drawing.Color.White
-        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType._numeric
+        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharePurchase.DecimalPoint = 7
         Me.numSharePurchase.Enabled = False
         Me.numSharePurchase.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1279,7 +1279,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         '
         Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numInvestmentCost.BackColor = System.Drawing.Color.White
-        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType._numeric
+        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
         Me.numInvestmentCost.Enabled = False
         Me.numInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1491,7 +1491,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(197, 190)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -1515,7 +1515,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         Me.cboPercentageShareholding.assemblyName = "ObreRix"
         Me.cboPercentageShareholding.BackColor = System.Drawing.Color.Transparent
         Me.cboPercentageShareholding.ConnectionString = Nothing
-        Me.cboPercentageShareholding.DataType = DrateTix.FMerge_LookUp.intDataType._string
+        Me.cboPercentageShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPercentageShareholding.DecimalPoint = 0
         Me.cboPercentageShareholding.IncludeField = Nothing
         Me.cboPercentageShareholding.IncludeID = False
@@ -1524,7 +1524,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         Me.cboPercentageShareholding.MaxLength = Nothing
         Me.cboPercentageShareholding.Name = "cboPercentageShareholding"
         Me.cboPercentageShareholding.OrderBy = Nothing
-        Me.cboPercentageShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL
+        Me.cboPercentageShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPercentageShareholding.ReturnValue = Nothing
         Me.cboPercentageShareholding.RowsPerPage = 0
         Me.cboPercentageShareholding.SetQuerry = Nothing
@@ -1541,7 +1541,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType._string
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -1550,7 +1550,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -1607,7 +1607,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType._string
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -1616,7 +1616,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.COLUMN
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -1633,7 +1633,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType._string
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -1642,7 +1642,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQL
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -1992,7 +1992,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(635, 386)
@@ -2003,7 +2003,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(493, 386)
@@ -2181,7 +2181,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         '
         'numAcqClosingCode
         '
-        Me.numAcqClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.numAcqClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqClosingCode.Enabled = False
         Me.numAcqClosingCode.Location = New System.Drawing.Point(198, 31)
         Me.numAcqClosingCode.Name = "numAcqClosingCode"
@@ -2191,7 +2191,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         'numAcqClosingRate
         '
         Me.numAcqClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numAcqClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType._numeric
+        Me.numAcqClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAcqClosingRate.DecimalPoint = 7
         Me.numAcqClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAcqClosingRate.Location = New System.Drawing.Point(416, 31)
@@ -2203,7 +2203,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         '
         'numAcqAvrDesc
         '
-        Me.numAcqAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.numAcqAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqAvrDesc.Enabled = False
         Me.numAcqAvrDesc.Location = New System.Drawing.Point(265, 55)
         Me.numAcqAvrDesc.Name = "numAcqAvrDesc"
@@ -2213,7 +2213,7 @@ Partial Class W_PiecemealMinorityInterestDisposal
         'numAcqAvrRate
         '
         Me.numAcqAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numAcqAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType._numeric
+        Me.numAcqAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAcqAvrRate.DecimalPoint = 7
         Me.numAcqAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAcqAvrRate.Location = New System.Drawing.Point(416, 55)

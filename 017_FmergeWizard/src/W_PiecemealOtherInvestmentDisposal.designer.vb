@@ -520,7 +520,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         'txtAcquisition
         '
-        Me.txtAcquisition.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtAcquisition.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAcquisition.Enabled = False
         Me.txtAcquisition.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAcquisition.Location = New System.Drawing.Point(522, 98)
@@ -572,7 +572,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         'txtDisposalGroup
         '
-        Me.txtDisposalGroup.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDisposalGroup.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisposalGroup.Enabled = False
         Me.txtDisposalGroup.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDisposalGroup.Location = New System.Drawing.Point(522, 121)
@@ -584,7 +584,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         'txtDisposalCompany
         '
-        Me.txtDisposalCompany.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDisposalCompany.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisposalCompany.Enabled = False
         Me.txtDisposalCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDisposalCompany.Location = New System.Drawing.Point(522, 75)
@@ -596,7 +596,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         'txtCostofInvestment
         '
-        Me.txtCostofInvestment.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtCostofInvestment.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCostofInvestment.Enabled = False
         Me.txtCostofInvestment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCostofInvestment.Location = New System.Drawing.Point(522, 52)
@@ -608,7 +608,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         'txtDisposalProceed
         '
-        Me.txtDisposalProceed.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDisposalProceed.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDisposalProceed.Enabled = False
         Me.txtDisposalProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDisposalProceed.Location = New System.Drawing.Point(522, 29)
@@ -803,7 +803,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         Me.cboGain.assemblyName = Nothing
         Me.cboGain.BackColor = System.Drawing.Color.Transparent
         Me.cboGain.ConnectionString = Nothing
-        Me.cboGain.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGain.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGain.DecimalPoint = 0
         Me.cboGain.IncludeField = Nothing
         Me.cboGain.IncludeID = False
@@ -811,7 +811,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         Me.cboGain.MaxLength = Nothing
         Me.cboGain.Name = "cboGain"
         Me.cboGain.OrderBy = Nothing
-        Me.cboGain.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.cboGain.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGain.ReturnValue = Nothing
         Me.cboGain.RowsPerPage = 0
         Me.cboGain.SetQuerry = Nothing
@@ -1159,7 +1159,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(105, 46)
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
         Me.txtAggregateCode2.Size = New System.Drawing.Size(195, 21)
@@ -1544,7 +1544,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         'txtAggregateCode
         '
-        Me.txtAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode.Location = New System.Drawing.Point(109, 48)
         Me.txtAggregateCode.Name = "txtAggregateCode"
         Me.txtAggregateCode.Size = New System.Drawing.Size(195, 21)
@@ -1772,7 +1772,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         'numShareholding
         '
         Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
         Me.numShareholding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numShareholding.Location = New System.Drawing.Point(641, 400)
@@ -1977,7 +1977,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         'numDisposalProceed
         '
         Me.numDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDisposalProceed.DecimalPoint = 7
         Me.numDisposalProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDisposalProceed.Location = New System.Drawing.Point(651, 403)
@@ -1999,7 +1999,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         'numCost2
         '
         Me.numCost2.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.numCost2.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numCost2.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost2.DecimalPoint = 7
         Me.numCost2.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numCost2.Location = New System.Drawing.Point(110, 380)
@@ -2021,7 +2021,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         'numCost
         '
         Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 7
         Me.numCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numCost.Location = New System.Drawing.Point(110, 180)
@@ -2110,7 +2110,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         Me.numCostDisp.AcceptsReturn = True
         Me.numCostDisp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.numCostDisp.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numCostDisp.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCostDisp.DecimalPoint = 7
         Me.numCostDisp.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numCostDisp.Location = New System.Drawing.Point(385, 380)
@@ -2124,7 +2124,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         Me.numShareDisp.AcceptsReturn = True
         Me.numShareDisp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.numShareDisp.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numShareDisp.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareDisp.DecimalPoint = 7
         Me.numShareDisp.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numShareDisp.Location = New System.Drawing.Point(651, 380)
@@ -2138,7 +2138,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         Me.numNoofshareP.AcceptsReturn = True
         Me.numNoofshareP.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.numNoofshareP.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numNoofshareP.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numNoofshareP.DecimalPoint = 7
         Me.numNoofshareP.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numNoofshareP.Location = New System.Drawing.Point(646, 180)
@@ -2160,7 +2160,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         'numInvestmentCost
         '
         Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
-        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
         Me.numInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numInvestmentCost.Location = New System.Drawing.Point(376, 180)
@@ -2380,7 +2380,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         'txtDispClosingRate
         '
         Me.txtDispClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.txtDispClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtDispClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDispClosingRate.DecimalPoint = 13
         Me.txtDispClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDispClosingRate.Location = New System.Drawing.Point(448, 292)
@@ -2394,7 +2394,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         'txtDispDesc
         '
-        Me.txtDispDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDispDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDispDesc.Enabled = False
         Me.txtDispDesc.Location = New System.Drawing.Point(297, 292)
         Me.txtDispDesc.Name = "txtDispDesc"
@@ -2405,7 +2405,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         'txtDispCode
         '
-        Me.txtDispCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtDispCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDispCode.Enabled = False
         Me.txtDispCode.Location = New System.Drawing.Point(230, 292)
         Me.txtDispCode.Name = "txtDispCode"
@@ -2432,7 +2432,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -2440,7 +2440,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -2506,7 +2506,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         'txtDispAvgRate
         '
         Me.txtDispAvgRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.txtDispAvgRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtDispAvgRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDispAvgRate.DecimalPoint = 13
         Me.txtDispAvgRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDispAvgRate.Location = New System.Drawing.Point(448, 316)
@@ -2520,7 +2520,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         'txtCurDesc
         '
-        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurDesc.Enabled = False
         Me.txtCurDesc.Location = New System.Drawing.Point(297, 316)
         Me.txtCurDesc.Name = "txtCurDesc"
@@ -2531,7 +2531,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         '
         'txtCurCode
         '
-        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurCode.Enabled = False
         Me.txtCurCode.Location = New System.Drawing.Point(230, 316)
         Me.txtCurCode.Name = "txtCurCode"
@@ -2600,7 +2600,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -2608,7 +2608,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Code
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -2625,7 +2625,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -2633,7 +2633,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -2829,7 +2829,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         Me.FMerge_LookUp2.assemblyName = Nothing
         Me.FMerge_LookUp2.BackColor = System.Drawing.Color.Transparent
         Me.FMerge_LookUp2.ConnectionString = Nothing
-        Me.FMerge_LookUp2.DataType = DrateTix.FMerge_LookUp.intDataType.Text
+        Me.FMerge_LookUp2.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.FMerge_LookUp2.DecimalPoint = 0
         Me.FMerge_LookUp2.IncludeField = Nothing
         Me.FMerge_LookUp2.IncludeID = False
@@ -2837,7 +2837,7 @@ Partial Class W_PiecemealOtherInvestmentDisposal
         Me.FMerge_LookUp2.MaxLength = Nothing
         Me.FMerge_LookUp2.Name = "FMerge_LookUp2"
         Me.FMerge_LookUp2.OrderBy = Nothing
-        Me.FMerge_LookUp2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Text
+        Me.FMerge_LookUp2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.FMerge_LookUp2.ReturnValue = Nothing
         Me.FMerge_LookUp2.RowsPerPage = 0
         Me.FMerge_LookUp2.SetQuerry = Nothing

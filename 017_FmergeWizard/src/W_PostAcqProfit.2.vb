@@ -365,7 +365,7 @@ Partial Class W_PostAcqProfit
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(635, 393)
@@ -376,7 +376,7 @@ Partial Class W_PostAcqProfit
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(493, 393)
@@ -613,7 +613,7 @@ Partial Class W_PostAcqProfit
         Me.cboRealised.assemblyName = "ObreRix"
         Me.cboRealised.BackColor = System.Drawing.Color.Transparent
         Me.cboRealised.ConnectionString = Nothing
-        Me.cboRealised.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboRealised.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboRealised.DecimalPoint = 0
         Me.cboRealised.IncludeField = Nothing
         Me.cboRealised.IncludeID = False
@@ -621,7 +621,7 @@ Partial Class W_PostAcqProfit
         Me.cboRealised.MaxLength = Nothing
         Me.cboRealised.Name = "cboRealised"
         Me.cboRealised.OrderBy = Nothing
-        Me.cboRealised.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query1
+        Me.cboRealised.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboRealised.ReturnValue = Nothing
         Me.cboRealised.RowsPerPage = 0
         Me.cboRealised.SetQuerry = Nothing
@@ -647,7 +647,7 @@ Partial Class W_PostAcqProfit
         Me.cboInvestment.assemblyName = "ObreRix"
         Me.cboInvestment.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestment.ConnectionString = Nothing
-        Me.cboInvestment.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboInvestment.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestment.DecimalPoint = 0
         Me.cboInvestment.IncludeField = Nothing
         Me.cboInvestment.IncludeID = False
@@ -655,7 +655,7 @@ Partial Class W_PostAcqProfit
         Me.cboInvestment.MaxLength = Nothing
         Me.cboInvestment.Name = "cboInvestment"
         Me.cboInvestment.OrderBy = Nothing
-        Me.cboInvestment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query1
+        Me.cboInvestment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestment.ReturnValue = Nothing
         Me.cboInvestment.RowsPerPage = 0
         Me.cboInvestment.SetQuerry = Nothing
@@ -666,8 +666,8 @@ Partial Class W_PostAcqProfit
         '
         'numReserve
         '
-        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserve.DecimalPoint = 7
         Me.numReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numReserve.Location = New System.Drawing.Point(406, 180)
@@ -680,8 +680,8 @@ Partial Class W_PostAcqProfit
         '
         'numAmortised
         '
-        Me.numAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numAmortised.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numAmortised.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAmortised.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAmortised.DecimalPoint = 7
         Me.numAmortised.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAmortised.Location = New System.Drawing.Point(406, 153)
@@ -694,8 +694,8 @@ Partial Class W_PostAcqProfit
         '
         'numWriteOff
         '
-        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOff.DecimalPoint = 7
         Me.numWriteOff.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numWriteOff.Location = New System.Drawing.Point(406, 126)
@@ -724,7 +724,7 @@ Partial Class W_PostAcqProfit
         Me.cboAmortised.assemblyName = "ObreRix"
         Me.cboAmortised.BackColor = System.Drawing.Color.Transparent
         Me.cboAmortised.ConnectionString = Nothing
-        Me.cboAmortised.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboAmortised.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAmortised.DecimalPoint = 0
         Me.cboAmortised.IncludeField = Nothing
         Me.cboAmortised.IncludeID = False
@@ -732,7 +732,7 @@ Partial Class W_PostAcqProfit
         Me.cboAmortised.MaxLength = Nothing
         Me.cboAmortised.Name = "cboAmortised"
         Me.cboAmortised.OrderBy = Nothing
-        Me.cboAmortised.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query1
+        Me.cboAmortised.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAmortised.ReturnValue = Nothing
         Me.cboAmortised.RowsPerPage = 0
         Me.cboAmortised.SetQuerry = Nothing
@@ -760,7 +760,7 @@ Partial Class W_PostAcqProfit
         Me.cboReserve.assemblyName = "ObreRix"
         Me.cboReserve.BackColor = System.Drawing.Color.Transparent
         Me.cboReserve.ConnectionString = Nothing
-        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserve.DecimalPoint = 0
         Me.cboReserve.IncludeField = Nothing
         Me.cboReserve.IncludeID = False
@@ -768,7 +768,7 @@ Partial Class W_PostAcqProfit
         Me.cboReserve.MaxLength = Nothing
         Me.cboReserve.Name = "cboReserve"
         Me.cboReserve.OrderBy = Nothing
-        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query1
+        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserve.ReturnValue = Nothing
         Me.cboReserve.RowsPerPage = 0
         Me.cboReserve.SetQuerry = Nothing
@@ -796,7 +796,7 @@ Partial Class W_PostAcqProfit
         Me.cboGoodwill.assemblyName = "ObreRix"
         Me.cboGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboGoodwill.ConnectionString = Nothing
-        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGoodwill.DecimalPoint = 0
         Me.cboGoodwill.IncludeField = Nothing
         Me.cboGoodwill.IncludeID = False
@@ -804,7 +804,7 @@ Partial Class W_PostAcqProfit
         Me.cboGoodwill.MaxLength = Nothing
         Me.cboGoodwill.Name = "cboGoodwill"
         Me.cboGoodwill.OrderBy = Nothing
-        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query1
+        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGoodwill.ReturnValue = Nothing
         Me.cboGoodwill.RowsPerPage = 0
         Me.cboGoodwill.SetQuerry = Nothing
@@ -1035,8 +1035,8 @@ Partial Class W_PostAcqProfit
         '
         'numDispAvrRate
         '
-        Me.numDispAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numDispAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numDispAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numDispAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDispAvrRate.DecimalPoint = 13
         Me.numDispAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDispAvrRate.Location = New System.Drawing.Point(423, 53)
@@ -1048,7 +1048,7 @@ Partial Class W_PostAcqProfit
         '
         'numDispAvrDesc
         '
-        Me.numDispAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.numDispAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispAvrDesc.Enabled = False
         Me.numDispAvrDesc.Location = New System.Drawing.Point(272, 53)
         Me.numDispAvrDesc.Name = "numDispAvrDesc"
@@ -1058,7 +1058,7 @@ Partial Class W_PostAcqProfit
         '
         'numDispAvrCode
         '
-        Me.numDispAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.numDispAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispAvrCode.Enabled = False
         Me.numDispAvrCode.Location = New System.Drawing.Point(205, 53)
         Me.numDispAvrCode.Name = "numDispAvrCode"
@@ -1077,8 +1077,8 @@ Partial Class W_PostAcqProfit
         '
         'numDispClosingRate
         '
-        Me.numDispClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numDispClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numDispClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numDispClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDispClosingRate.DecimalPoint = 13
         Me.numDispClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDispClosingRate.Location = New System.Drawing.Point(423, 30)
@@ -1090,7 +1090,7 @@ Partial Class W_PostAcqProfit
         '
         'numDispClosingDesc
         '
-        Me.numDispClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.numDispClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispClosingDesc.Enabled = False
         Me.numDispClosingDesc.Location = New System.Drawing.Point(272, 30)
         Me.numDispClosingDesc.Name = "numDispClosingDesc"
@@ -1100,7 +1100,7 @@ Partial Class W_PostAcqProfit
         '
         'numDispClosingCode
         '
-        Me.numDispClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.numDispClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numDispClosingCode.Enabled = False
         Me.numDispClosingCode.Location = New System.Drawing.Point(205, 30)
         Me.numDispClosingCode.Name = "numDispClosingCode"
@@ -1300,8 +1300,8 @@ Partial Class W_PostAcqProfit
         '
         'numDisposalProceed
         '
-        Me.numDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numDisposalProceed.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numDisposalProceed.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numDisposalProceed.DecimalPoint = 7
         Me.numDisposalProceed.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numDisposalProceed.Location = New System.Drawing.Point(668, 9)
@@ -1509,8 +1509,8 @@ Partial Class W_PostAcqProfit
         '
         'numAcqAvrRate
         '
-        Me.numAcqAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numAcqAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numAcqAvrRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAcqAvrRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAcqAvrRate.DecimalPoint = 13
         Me.numAcqAvrRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAcqAvrRate.Location = New System.Drawing.Point(426, 53)
@@ -1522,7 +1522,7 @@ Partial Class W_PostAcqProfit
         '
         'numAcqAvrDesc
         '
-        Me.numAcqAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.numAcqAvrDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqAvrDesc.Enabled = False
         Me.numAcqAvrDesc.Location = New System.Drawing.Point(275, 53)
         Me.numAcqAvrDesc.Name = "numAcqAvrDesc"
@@ -1532,7 +1532,7 @@ Partial Class W_PostAcqProfit
         '
         'numAcqAvrCode
         '
-        Me.numAcqAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.numAcqAvrCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqAvrCode.Enabled = False
         Me.numAcqAvrCode.Location = New System.Drawing.Point(208, 53)
         Me.numAcqAvrCode.Name = "numAcqAvrCode"
@@ -1551,8 +1551,8 @@ Partial Class W_PostAcqProfit
         '
         'numAcqClosingRate
         '
-        Me.numAcqClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numAcqClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numAcqClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAcqClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAcqClosingRate.DecimalPoint = 13
         Me.numAcqClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAcqClosingRate.Location = New System.Drawing.Point(426, 30)
@@ -1564,7 +1564,7 @@ Partial Class W_PostAcqProfit
         '
         'numAcqClosingDesc
         '
-        Me.numAcqClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.numAcqClosingDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqClosingDesc.Enabled = False
         Me.numAcqClosingDesc.Location = New System.Drawing.Point(275, 30)
         Me.numAcqClosingDesc.Name = "numAcqClosingDesc"
@@ -1574,7 +1574,7 @@ Partial Class W_PostAcqProfit
         '
         'numAcqClosingCode
         '
-        Me.numAcqClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.numAcqClosingCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numAcqClosingCode.Enabled = False
         Me.numAcqClosingCode.Location = New System.Drawing.Point(208, 30)
         Me.numAcqClosingCode.Name = "numAcqClosingCode"
@@ -1972,8 +1972,8 @@ Partial Class W_PostAcqProfit
         '
         'numShareholding
         '
-        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
         Me.numShareholding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numShareholding.Location = New System.Drawing.Point(642, 400)
@@ -2190,8 +2190,8 @@ Partial Class W_PostAcqProfit
         '
         'numBalance
         '
-        Me.numBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numBalance.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numBalance.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numBalance.DecimalPoint = 7
         Me.numBalance.Enabled = False
         Me.numBalance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -2214,8 +2214,8 @@ Partial Class W_PostAcqProfit
         '
         'numCost2
         '
-        Me.numCost2.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNone
-        Me.numCost2.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numCost2.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numCost2.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost2.DecimalPoint = 7
         Me.numCost2.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numCost2.Location = New System.Drawing.Point(105, 380)
@@ -2248,8 +2248,8 @@ Partial Class W_PostAcqProfit
         '
         'numSharePurchase2
         '
-        Me.numSharePurchase2.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numSharePurchase2.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numSharePurchase2.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numSharePurchase2.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharePurchase2.DecimalPoint = 7
         Me.numSharePurchase2.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numSharePurchase2.Location = New System.Drawing.Point(648, 380)
@@ -2271,8 +2271,8 @@ Partial Class W_PostAcqProfit
         '
         'numInvestmentCost2
         '
-        Me.numInvestmentCost2.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numInvestmentCost2.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numInvestmentCost2.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numInvestmentCost2.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost2.DecimalPoint = 7
         Me.numInvestmentCost2.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numInvestmentCost2.Location = New System.Drawing.Point(379, 380)
@@ -2324,8 +2324,8 @@ Partial Class W_PostAcqProfit
         '
         'numCost
         '
-        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNone
-        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 7
         Me.numCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numCost.Location = New System.Drawing.Point(105, 174)
@@ -2358,8 +2358,8 @@ Partial Class W_PostAcqProfit
         '
         'numSharePurchase
         '
-        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharePurchase.DecimalPoint = 7
         Me.numSharePurchase.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numSharePurchase.Location = New System.Drawing.Point(648, 174)
@@ -2381,8 +2381,8 @@ Partial Class W_PostAcqProfit
         '
         'numInvestmentCost
         '
-        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
         Me.numInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numInvestmentCost.Location = New System.Drawing.Point(379, 174)
@@ -2626,7 +2626,7 @@ Partial Class W_PostAcqProfit
         Me.cboPercentageShareholding.assemblyName = "ObreRix"
         Me.cboPercentageShareholding.BackColor = System.Drawing.Color.Transparent
         Me.cboPercentageShareholding.ConnectionString = Nothing
-        Me.cboPercentageShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboPercentageShareholding.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPercentageShareholding.DecimalPoint = 0
         Me.cboPercentageShareholding.IncludeField = Nothing
         Me.cboPercentageShareholding.IncludeID = False
@@ -2634,7 +2634,7 @@ Partial Class W_PostAcqProfit
         Me.cboPercentageShareholding.MaxLength = Nothing
         Me.cboPercentageShareholding.Name = "cboPercentageShareholding"
         Me.cboPercentageShareholding.OrderBy = Nothing
-        Me.cboPercentageShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query1
+        Me.cboPercentageShareholding.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPercentageShareholding.ReturnValue = Nothing
         Me.cboPercentageShareholding.RowsPerPage = 0
         Me.cboPercentageShareholding.SetQuerry = Nothing
@@ -2655,8 +2655,8 @@ Partial Class W_PostAcqProfit
         '
         'txtDispRate
         '
-        Me.txtDispRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtDispRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.txtDispRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtDispRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtDispRate.DecimalPoint = 13
         Me.txtDispRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtDispRate.Location = New System.Drawing.Point(442, 319)
@@ -2670,7 +2670,7 @@ Partial Class W_PostAcqProfit
         '
         'txtDispDesc
         '
-        Me.txtDispDesc.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtDispDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDispDesc.Enabled = False
         Me.txtDispDesc.Location = New System.Drawing.Point(291, 319)
         Me.txtDispDesc.Name = "txtDispDesc"
@@ -2681,7 +2681,7 @@ Partial Class W_PostAcqProfit
         '
         'txtDispCode
         '
-        Me.txtDispCode.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtDispCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtDispCode.Enabled = False
         Me.txtDispCode.Location = New System.Drawing.Point(224, 319)
         Me.txtDispCode.Name = "txtDispCode"
@@ -2702,8 +2702,8 @@ Partial Class W_PostAcqProfit
         '
         'txtAcqRate
         '
-        Me.txtAcqRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtAcqRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.txtAcqRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtAcqRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtAcqRate.DecimalPoint = 13
         Me.txtAcqRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtAcqRate.Location = New System.Drawing.Point(442, 296)
@@ -2717,7 +2717,7 @@ Partial Class W_PostAcqProfit
         '
         'txtAcqDesc
         '
-        Me.txtAcqDesc.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtAcqDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAcqDesc.Enabled = False
         Me.txtAcqDesc.Location = New System.Drawing.Point(291, 296)
         Me.txtAcqDesc.Name = "txtAcqDesc"
@@ -2728,7 +2728,7 @@ Partial Class W_PostAcqProfit
         '
         'txtAcqCode
         '
-        Me.txtAcqCode.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtAcqCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAcqCode.Enabled = False
         Me.txtAcqCode.Location = New System.Drawing.Point(224, 296)
         Me.txtAcqCode.Name = "txtAcqCode"
@@ -2745,7 +2745,7 @@ Partial Class W_PostAcqProfit
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -2753,7 +2753,7 @@ Partial Class W_PostAcqProfit
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query1
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -2828,8 +2828,8 @@ Partial Class W_PostAcqProfit
         '
         'txtCurRate
         '
-        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.DecimalValueOnly
+        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCurRate.DecimalPoint = 13
         Me.txtCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCurRate.Location = New System.Drawing.Point(442, 343)
@@ -2843,7 +2843,7 @@ Partial Class W_PostAcqProfit
         '
         'txtCurDesc
         '
-        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurDesc.Enabled = False
         Me.txtCurDesc.Location = New System.Drawing.Point(291, 343)
         Me.txtCurDesc.Name = "txtCurDesc"
@@ -2854,7 +2854,7 @@ Partial Class W_PostAcqProfit
         '
         'txtCurCode
         '
-        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.AlphaNumeric
+        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurCode.Enabled = False
         Me.txtCurCode.Location = New System.Drawing.Point(224, 343)
         Me.txtCurCode.Name = "txtCurCode"
@@ -2923,7 +2923,7 @@ Partial Class W_PostAcqProfit
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -2931,7 +2931,7 @@ Partial Class W_PostAcqProfit
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query2
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -2948,7 +2948,7 @@ Partial Class W_PostAcqProfit
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -2956,7 +2956,7 @@ Partial Class W_PostAcqProfit
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query1
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -3335,7 +3335,7 @@ Partial Class W_PostAcqProfit
         Me.FMerge_LookUp2.assemblyName = Nothing
         Me.FMerge_LookUp2.BackColor = System.Drawing.Color.Transparent
         Me.FMerge_LookUp2.ConnectionString = Nothing
-        Me.FMerge_LookUp2.DataType = DrateTix.FMerge_LookUp.intDataType.AlphaNumeric
+        Me.FMerge_LookUp2.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.FMerge_LookUp2.DecimalPoint = 0
         Me.FMerge_LookUp2.IncludeField = Nothing
         Me.FMerge_LookUp2.IncludeID = False
@@ -3343,7 +3343,7 @@ Partial Class W_PostAcqProfit
         Me.FMerge_LookUp2.MaxLength = Nothing
         Me.FMerge_LookUp2.Name = "FMerge_LookUp2"
         Me.FMerge_LookUp2.OrderBy = Nothing
-        Me.FMerge_LookUp2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Query1
+        Me.FMerge_LookUp2.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.FMerge_LookUp2.ReturnValue = Nothing
         Me.FMerge_LookUp2.RowsPerPage = 0
         Me.FMerge_LookUp2.SetQuerry = Nothing

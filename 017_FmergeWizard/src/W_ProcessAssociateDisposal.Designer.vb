@@ -240,7 +240,7 @@ Partial Class W_ProcessAssociateDisposal
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.StringText
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -249,7 +249,7 @@ Partial Class W_ProcessAssociateDisposal
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.General
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -528,8 +528,8 @@ Partial Class W_ProcessAssociateDisposal
         '
         'txtPLCurRate
         '
-        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Money
+        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPLCurRate.DecimalPoint = 13
         Me.txtPLCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPLCurRate.Location = New System.Drawing.Point(371, 121)
@@ -541,7 +541,7 @@ Partial Class W_ProcessAssociateDisposal
         '
         'txtPLCurDesc
         '
-        Me.txtPLCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.StringText
+        Me.txtPLCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPLCurDesc.Enabled = False
         Me.txtPLCurDesc.Location = New System.Drawing.Point(220, 121)
         Me.txtPLCurDesc.Name = "txtPLCurDesc"
@@ -551,7 +551,7 @@ Partial Class W_ProcessAssociateDisposal
         '
         'txtPLCurCode
         '
-        Me.txtPLCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.StringText
+        Me.txtPLCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPLCurCode.Enabled = False
         Me.txtPLCurCode.Location = New System.Drawing.Point(153, 121)
         Me.txtPLCurCode.Name = "txtPLCurCode"
@@ -561,8 +561,8 @@ Partial Class W_ProcessAssociateDisposal
         '
         'txtCurRate
         '
-        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Money
+        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCurRate.DecimalPoint = 13
         Me.txtCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCurRate.Location = New System.Drawing.Point(371, 79)
@@ -574,7 +574,7 @@ Partial Class W_ProcessAssociateDisposal
         '
         'txtCurDesc
         '
-        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.StringText
+        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurDesc.Enabled = False
         Me.txtCurDesc.Location = New System.Drawing.Point(220, 79)
         Me.txtCurDesc.Name = "txtCurDesc"
@@ -584,7 +584,7 @@ Partial Class W_ProcessAssociateDisposal
         '
         'txtCurCode
         '
-        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.StringText
+        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurCode.Enabled = False
         Me.txtCurCode.Location = New System.Drawing.Point(153, 79)
         Me.txtCurCode.Name = "txtCurCode"
@@ -643,7 +643,7 @@ Partial Class W_ProcessAssociateDisposal
         '
         'txtLocation
         '
-        Me.txtLocation.DataType = DrateTix.FMerge_TextBox.intDataType.StringText
+        Me.txtLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtLocation.Location = New System.Drawing.Point(153, 29)
         Me.txtLocation.Name = "txtLocation"
         Me.txtLocation.Size = New System.Drawing.Size(289, 21)
@@ -1038,9 +1038,9 @@ Partial Class W_ProcessAssociateDisposal
         '
         'numShareholding
         '
-        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numShareholding.BackColor = System.Drawing.Color.White
-        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Money
+        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
         Me.numShareholding.Enabled = False
         Me.numShareholding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1093,9 +1093,9 @@ Partial Class W_ProcessAssociateDisposal
         '
         'numTotalCOIShareAcq
         '
-        Me.numTotalCOIShareAcq.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Disallow
+        Me.numTotalCOIShareAcq.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numTotalCOIShareAcq.BackColor = System.Drawing.Color.White
-        Me.numTotalCOIShareAcq.DataType = DrateTix.FMerge_NumberBox.intDataType.Money
+        Me.numTotalCOIShareAcq.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numTotalCOIShareAcq.DecimalPoint = 7
         Me.numTotalCOIShareAcq.Enabled = False
         Me.numTotalCOIShareAcq.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1118,9 +1118,9 @@ Partial Class W_ProcessAssociateDisposal
         '
         'numSubsiSharePurchase
         '
-        Me.numSubsiSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.numSubsiSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numSubsiSharePurchase.BackColor = System.Drawing.Color.White
-        Me.numSubsiSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Money
+        Me.numSubsiSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSubsiSharePurchase.DecimalPoint = 7
         Me.numSubsiSharePurchase.Enabled = False
         Me.numSubsiSharePurchase.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1305,7 +1305,7 @@ Partial Class W_ProcessAssociateDisposal
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.StringText
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(345, 178)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -1320,7 +1320,7 @@ Partial Class W_ProcessAssociateDisposal
         Me.cboTaxCOA.assemblyName = Nothing
         Me.cboTaxCOA.BackColor = System.Drawing.Color.Transparent
         Me.cboTaxCOA.ConnectionString = Nothing
-        Me.cboTaxCOA.DataType = DrateTix.FMerge_LookUp.intDataType.StringText
+        Me.cboTaxCOA.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboTaxCOA.DecimalPoint = 0
         Me.cboTaxCOA.IncludeField = Nothing
         Me.cboTaxCOA.IncludeID = False
@@ -1329,7 +1329,7 @@ Partial Class W_ProcessAssociateDisposal
         Me.cboTaxCOA.MaxLength = Nothing
         Me.cboTaxCOA.Name = "cboTaxCOA"
         Me.cboTaxCOA.OrderBy = Nothing
-        Me.cboTaxCOA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.General
+        Me.cboTaxCOA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboTaxCOA.ReturnValue = Nothing
         Me.cboTaxCOA.RowsPerPage = 0
         Me.cboTaxCOA.SetQuerry = Nothing
@@ -1381,7 +1381,7 @@ Partial Class W_ProcessAssociateDisposal
         Me.cboPnlCOA.assemblyName = Nothing
         Me.cboPnlCOA.BackColor = System.Drawing.Color.Transparent
         Me.cboPnlCOA.ConnectionString = Nothing
-        Me.cboPnlCOA.DataType = DrateTix.FMerge_LookUp.intDataType.StringText
+        Me.cboPnlCOA.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPnlCOA.DecimalPoint = 0
         Me.cboPnlCOA.IncludeField = Nothing
         Me.cboPnlCOA.IncludeID = False
@@ -1390,7 +1390,7 @@ Partial Class W_ProcessAssociateDisposal
         Me.cboPnlCOA.MaxLength = Nothing
         Me.cboPnlCOA.Name = "cboPnlCOA"
         Me.cboPnlCOA.OrderBy = Nothing
-        Me.cboPnlCOA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.General
+        Me.cboPnlCOA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPnlCOA.ReturnValue = Nothing
         Me.cboPnlCOA.RowsPerPage = 0
         Me.cboPnlCOA.SetQuerry = Nothing
@@ -1421,7 +1421,7 @@ Partial Class W_ProcessAssociateDisposal
         Me.cboInvestmentCOA.assemblyName = Nothing
         Me.cboInvestmentCOA.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestmentCOA.ConnectionString = Nothing
-        Me.cboInvestmentCOA.DataType = DrateTix.FMerge_LookUp.intDataType.StringText
+        Me.cboInvestmentCOA.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestmentCOA.DecimalPoint = 0
         Me.cboInvestmentCOA.IncludeField = Nothing
         Me.cboInvestmentCOA.IncludeID = False
@@ -1430,7 +1430,7 @@ Partial Class W_ProcessAssociateDisposal
         Me.cboInvestmentCOA.MaxLength = Nothing
         Me.cboInvestmentCOA.Name = "cboInvestmentCOA"
         Me.cboInvestmentCOA.OrderBy = Nothing
-        Me.cboInvestmentCOA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.General
+        Me.cboInvestmentCOA.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestmentCOA.ReturnValue = Nothing
         Me.cboInvestmentCOA.RowsPerPage = 0
         Me.cboInvestmentCOA.SetQuerry = Nothing
@@ -1612,7 +1612,7 @@ Partial Class W_ProcessAssociateDisposal
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.StringText
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -1621,7 +1621,7 @@ Partial Class W_ProcessAssociateDisposal
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Function
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -1647,7 +1647,7 @@ Partial Class W_ProcessAssociateDisposal
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.StringText
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -1656,7 +1656,7 @@ Partial Class W_ProcessAssociateDisposal
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.General
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing

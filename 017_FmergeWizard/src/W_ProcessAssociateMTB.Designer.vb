@@ -54,7 +54,7 @@ Partial Class W_ProcessAssociateMTB
         'cboPeriod
         '
         Me.cboPeriod.Location = New System.Drawing.Point(307, 78)
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.MonthlyJVTB
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = "FiscalPeriod"
         Me.cboPeriod.SetQuerry = "SELECT Fin_Period_Code, FiscalPeriod FROM M_Period WITH (NOLOCK) INNER JOIN M_Yea" & _
             "r WITH (NOLOCK) ON M_Year.Fin_Year_Code = M_Period.Fin_Year_Code "

@@ -55,7 +55,7 @@ Partial Class W_ProcessAssociateOBTB
         '
         'cboPeriod
         '
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookUp_ListBox
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = "FiscalPeriod"
         Me.cboPeriod.SetQuerry = "SELECT Fin_Period_Code, FiscalPeriod FROM M_Period WITH (NOLOCK) INNER JOIN M_Yea" & _
             "r WITH (NOLOCK) ON M_Year.Fin_Year_Code = M_Period.Fin_Year_Code "

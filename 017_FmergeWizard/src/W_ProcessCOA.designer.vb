@@ -458,8 +458,8 @@ Partial Class W_ProcessCOA
         '
         'txtPLCurRate
         '
-        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Nagative
-        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.numeric
+        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPLCurRate.DecimalPoint = 7
         Me.txtPLCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPLCurRate.Location = New System.Drawing.Point(550, 318)
@@ -472,7 +472,7 @@ Partial Class W_ProcessCOA
         '
         'txtPLCurDesc
         '
-        Me.txtPLCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.txtPLCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPLCurDesc.Enabled = False
         Me.txtPLCurDesc.Location = New System.Drawing.Point(399, 318)
         Me.txtPLCurDesc.Name = "txtPLCurDesc"
@@ -483,7 +483,7 @@ Partial Class W_ProcessCOA
         '
         'txtPLCurCode
         '
-        Me.txtPLCurCode.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.txtPLCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPLCurCode.Enabled = False
         Me.txtPLCurCode.Location = New System.Drawing.Point(332, 318)
         Me.txtPLCurCode.Name = "txtPLCurCode"
@@ -504,8 +504,8 @@ Partial Class W_ProcessCOA
         '
         'txtCurRate
         '
-        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Nagative
-        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.numeric
+        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCurRate.DecimalPoint = 7
         Me.txtCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCurRate.Location = New System.Drawing.Point(550, 286)
@@ -518,7 +518,7 @@ Partial Class W_ProcessCOA
         '
         'txtCurDesc
         '
-        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurDesc.Enabled = False
         Me.txtCurDesc.Location = New System.Drawing.Point(399, 286)
         Me.txtCurDesc.Name = "txtCurDesc"
@@ -541,7 +541,7 @@ Partial Class W_ProcessCOA
         '
         'txtCurCode
         '
-        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurCode.Enabled = False
         Me.txtCurCode.Location = New System.Drawing.Point(332, 286)
         Me.txtCurCode.Name = "txtCurCode"
@@ -743,7 +743,7 @@ Partial Class W_ProcessCOA
         '
         'txtCOALocation
         '
-        Me.txtCOALocation.DataType = DrateTix.FMerge_TextBox.intDataType._string
+        Me.txtCOALocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCOALocation.Location = New System.Drawing.Point(335, 156)
         Me.txtCOALocation.Name = "txtCOALocation"
         Me.txtCOALocation.Size = New System.Drawing.Size(289, 20)
@@ -808,7 +808,7 @@ Partial Class W_ProcessCOA
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType._String
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -816,7 +816,7 @@ Partial Class W_ProcessCOA
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -842,7 +842,7 @@ Partial Class W_ProcessCOA
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType._String
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -850,7 +850,7 @@ Partial Class W_ProcessCOA
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Table
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing

@@ -480,7 +480,7 @@ Partial Class W_ProcessOtherInvestment
         Me.cboOtherInvestmentPL.assemblyName = "ObreRix"
         Me.cboOtherInvestmentPL.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherInvestmentPL.ConnectionString = Nothing
-        Me.cboOtherInvestmentPL.DataType = DrateTix.FMerge_LookUp.intDataType.CodeDescription
+        Me.cboOtherInvestmentPL.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherInvestmentPL.DecimalPoint = 0
         Me.cboOtherInvestmentPL.IncludeField = Nothing
         Me.cboOtherInvestmentPL.IncludeID = False
@@ -488,7 +488,7 @@ Partial Class W_ProcessOtherInvestment
         Me.cboOtherInvestmentPL.MaxLength = Nothing
         Me.cboOtherInvestmentPL.Name = "cboOtherInvestmentPL"
         Me.cboOtherInvestmentPL.OrderBy = Nothing
-        Me.cboOtherInvestmentPL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Generate
+        Me.cboOtherInvestmentPL.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherInvestmentPL.ReturnValue = Nothing
         Me.cboOtherInvestmentPL.RowsPerPage = 0
         Me.cboOtherInvestmentPL.SetQuerry = Nothing
@@ -515,7 +515,7 @@ Partial Class W_ProcessOtherInvestment
         Me.cboOtherInvestmentBS.assemblyName = "ObreRix"
         Me.cboOtherInvestmentBS.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherInvestmentBS.ConnectionString = Nothing
-        Me.cboOtherInvestmentBS.DataType = DrateTix.FMerge_LookUp.intDataType.CodeDescription
+        Me.cboOtherInvestmentBS.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherInvestmentBS.DecimalPoint = 0
         Me.cboOtherInvestmentBS.IncludeField = Nothing
         Me.cboOtherInvestmentBS.IncludeID = False
@@ -523,7 +523,7 @@ Partial Class W_ProcessOtherInvestment
         Me.cboOtherInvestmentBS.MaxLength = Nothing
         Me.cboOtherInvestmentBS.Name = "cboOtherInvestmentBS"
         Me.cboOtherInvestmentBS.OrderBy = Nothing
-        Me.cboOtherInvestmentBS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Generate
+        Me.cboOtherInvestmentBS.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherInvestmentBS.ReturnValue = Nothing
         Me.cboOtherInvestmentBS.RowsPerPage = 0
         Me.cboOtherInvestmentBS.SetQuerry = Nothing
@@ -585,8 +585,8 @@ Partial Class W_ProcessOtherInvestment
         '
         'numPercentage
         '
-        Me.numPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.BlockNegative
-        Me.numPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.FloatingNumber
+        Me.numPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numPercentage.DecimalPoint = 2
         Me.numPercentage.Enabled = False
         Me.numPercentage.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -608,8 +608,8 @@ Partial Class W_ProcessOtherInvestment
         '
         'numCostInvestment
         '
-        Me.numCostInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.BlockNegative
-        Me.numCostInvestment.DataType = DrateTix.FMerge_NumberBox.intDataType.FloatingNumber
+        Me.numCostInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numCostInvestment.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCostInvestment.DecimalPoint = 2
         Me.numCostInvestment.Enabled = False
         Me.numCostInvestment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -667,7 +667,7 @@ Partial Class W_ProcessOtherInvestment
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.CodeDescription
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -675,7 +675,7 @@ Partial Class W_ProcessOtherInvestment
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.RecentLookUp
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -692,7 +692,7 @@ Partial Class W_ProcessOtherInvestment
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.CodeDescription
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -700,7 +700,7 @@ Partial Class W_ProcessOtherInvestment
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Generate
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -728,7 +728,7 @@ Partial Class W_ProcessOtherInvestment
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.CodeDescription
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -736,7 +736,7 @@ Partial Class W_ProcessOtherInvestment
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Generate
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing

@@ -557,7 +557,7 @@ Partial Class W_ProcessOtherInvestmentDisposal
         Me.cboOtherInvestment.assemblyName = "ObreRix"
         Me.cboOtherInvestment.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherInvestment.ConnectionString = Nothing
-        Me.cboOtherInvestment.DataType = DrateTix.FMerge_LookUp.intDataType.TEXT
+        Me.cboOtherInvestment.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherInvestment.DecimalPoint = 0
         Me.cboOtherInvestment.IncludeField = Nothing
         Me.cboOtherInvestment.IncludeID = False
@@ -565,7 +565,7 @@ Partial Class W_ProcessOtherInvestmentDisposal
         Me.cboOtherInvestment.MaxLength = Nothing
         Me.cboOtherInvestment.Name = "cboOtherInvestment"
         Me.cboOtherInvestment.OrderBy = Nothing
-        Me.cboOtherInvestment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboOtherInvestment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherInvestment.ReturnValue = Nothing
         Me.cboOtherInvestment.RowsPerPage = 0
         Me.cboOtherInvestment.SetQuerry = Nothing
@@ -596,8 +596,8 @@ Partial Class W_ProcessOtherInvestmentDisposal
         '
         'numPercentage
         '
-        Me.numPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal_Number
+        Me.numPercentage.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numPercentage.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numPercentage.DecimalPoint = 2
         Me.numPercentage.Enabled = False
         Me.numPercentage.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -619,8 +619,8 @@ Partial Class W_ProcessOtherInvestmentDisposal
         '
         'numCostInvestment
         '
-        Me.numCostInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numCostInvestment.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal_Number
+        Me.numCostInvestment.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numCostInvestment.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCostInvestment.DecimalPoint = 2
         Me.numCostInvestment.Enabled = False
         Me.numCostInvestment.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -687,7 +687,7 @@ Partial Class W_ProcessOtherInvestmentDisposal
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.TEXT
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -695,7 +695,7 @@ Partial Class W_ProcessOtherInvestmentDisposal
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.All
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -712,7 +712,7 @@ Partial Class W_ProcessOtherInvestmentDisposal
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.TEXT
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -720,7 +720,7 @@ Partial Class W_ProcessOtherInvestmentDisposal
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Specific
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -956,7 +956,7 @@ Partial Class W_ProcessOtherInvestmentDisposal
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.TEXT
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -964,7 +964,7 @@ Partial Class W_ProcessOtherInvestmentDisposal
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Specific
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -1219,8 +1219,8 @@ Partial Class W_ProcessOtherInvestmentDisposal
         '
         'txtPLCurRate
         '
-        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal_Number
+        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPLCurRate.DecimalPoint = 13
         Me.txtPLCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPLCurRate.Location = New System.Drawing.Point(367, 121)
@@ -1232,7 +1232,7 @@ Partial Class W_ProcessOtherInvestmentDisposal
         '
         'txtPLCurDesc
         '
-        Me.txtPLCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.TEXT
+        Me.txtPLCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPLCurDesc.Enabled = False
         Me.txtPLCurDesc.Location = New System.Drawing.Point(216, 121)
         Me.txtPLCurDesc.Name = "txtPLCurDesc"
@@ -1241,7 +1241,7 @@ Partial Class W_ProcessOtherInvestmentDisposal
         '
         'txtPLCurCode
         '
-        Me.txtPLCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.TEXT
+        Me.txtPLCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPLCurCode.Enabled = False
         Me.txtPLCurCode.Location = New System.Drawing.Point(149, 121)
         Me.txtPLCurCode.Name = "txtPLCurCode"
@@ -1250,8 +1250,8 @@ Partial Class W_ProcessOtherInvestmentDisposal
         '
         'txtCurRate
         '
-        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal_Number
+        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCurRate.DecimalPoint = 13
         Me.txtCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCurRate.Location = New System.Drawing.Point(367, 79)
@@ -1263,7 +1263,7 @@ Partial Class W_ProcessOtherInvestmentDisposal
         '
         'txtCurDesc
         '
-        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.TEXT
+        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurDesc.Enabled = False
         Me.txtCurDesc.Location = New System.Drawing.Point(216, 79)
         Me.txtCurDesc.Name = "txtCurDesc"
@@ -1272,7 +1272,7 @@ Partial Class W_ProcessOtherInvestmentDisposal
         '
         'txtCurCode
         '
-        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.TEXT
+        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurCode.Enabled = False
         Me.txtCurCode.Location = New System.Drawing.Point(149, 79)
         Me.txtCurCode.Name = "txtCurCode"
@@ -1330,7 +1330,7 @@ Partial Class W_ProcessOtherInvestmentDisposal
         '
         'txtLocation
         '
-        Me.txtLocation.DataType = DrateTix.FMerge_TextBox.intDataType.TEXT
+        Me.txtLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtLocation.Location = New System.Drawing.Point(153, 29)
         Me.txtLocation.Name = "txtLocation"
         Me.txtLocation.Size = New System.Drawing.Size(289, 21)

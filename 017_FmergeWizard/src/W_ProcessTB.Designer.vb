@@ -554,8 +554,8 @@ Partial Class W_ProcessTB
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Disallow
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Currency
+        Me.txtTotalCredit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalCredit.DecimalPoint = 2
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -568,8 +568,8 @@ Partial Class W_ProcessTB
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Disallow
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Currency
+        Me.txtTotalDebit.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtTotalDebit.DecimalPoint = 2
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -592,8 +592,8 @@ Partial Class W_ProcessTB
         '
         'txtRoundDiff
         '
-        Me.txtRoundDiff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Disallow
-        Me.txtRoundDiff.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtRoundDiff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtRoundDiff.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtRoundDiff.DecimalPoint = 2
         Me.txtRoundDiff.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtRoundDiff.Location = New System.Drawing.Point(266, 432)
@@ -605,8 +605,8 @@ Partial Class W_ProcessTB
         '
         'txtExcDiff
         '
-        Me.txtExcDiff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Disallow
-        Me.txtExcDiff.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtExcDiff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.txtExcDiff.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtExcDiff.DecimalPoint = 2
         Me.txtExcDiff.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtExcDiff.Location = New System.Drawing.Point(266, 459)
@@ -1215,8 +1215,8 @@ Partial Class W_ProcessTB
         '
         'txtPLCurRate
         '
-        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPLCurRate.DecimalPoint = 13
         Me.txtPLCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPLCurRate.Location = New System.Drawing.Point(577, 309)
@@ -1246,8 +1246,8 @@ Partial Class W_ProcessTB
         '
         'txtCurRate
         '
-        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCurRate.DecimalPoint = 13
         Me.txtCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCurRate.Location = New System.Drawing.Point(577, 267)
@@ -1419,7 +1419,7 @@ Partial Class W_ProcessTB
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Spc
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing

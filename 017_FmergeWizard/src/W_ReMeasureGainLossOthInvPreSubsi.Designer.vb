@@ -353,7 +353,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -362,7 +362,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.INT
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -373,7 +373,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'txtOCIEntry
         '
-        Me.txtOCIEntry.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtOCIEntry.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtOCIEntry.Location = New System.Drawing.Point(198, 278)
         Me.txtOCIEntry.MaxLength = 100
         Me.txtOCIEntry.Name = "txtOCIEntry"
@@ -403,7 +403,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'txtJournal
         '
-        Me.txtJournal.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtJournal.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtJournal.Location = New System.Drawing.Point(198, 251)
         Me.txtJournal.MaxLength = 100
         Me.txtJournal.Name = "txtJournal"
@@ -457,7 +457,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -466,7 +466,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.INTwithBlank
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -494,7 +494,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -503,7 +503,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.INT
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -892,9 +892,9 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numCost
         '
-        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
+        Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numCost.BackColor = System.Drawing.Color.White
-        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 7
         Me.numCost.Enabled = False
         Me.numCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -918,9 +918,9 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numSharePurchase
         '
-        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
+        Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numSharePurchase.BackColor = System.Drawing.Color.White
-        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharePurchase.DecimalPoint = 7
         Me.numSharePurchase.Enabled = False
         Me.numSharePurchase.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -934,9 +934,9 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numInvestmentCost
         '
-        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
+        Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numInvestmentCost.BackColor = System.Drawing.Color.White
-        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
         Me.numInvestmentCost.Enabled = False
         Me.numInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1149,9 +1149,9 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numShareholding
         '
-        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
+        Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numShareholding.BackColor = System.Drawing.Color.White
-        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
         Me.numShareholding.Enabled = False
         Me.numShareholding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1443,7 +1443,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboOthInvestmentSubsidiary.assemblyName = "ObreRix"
         Me.cboOthInvestmentSubsidiary.BackColor = System.Drawing.Color.Transparent
         Me.cboOthInvestmentSubsidiary.ConnectionString = Nothing
-        Me.cboOthInvestmentSubsidiary.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboOthInvestmentSubsidiary.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOthInvestmentSubsidiary.DecimalPoint = 0
         Me.cboOthInvestmentSubsidiary.IncludeField = Nothing
         Me.cboOthInvestmentSubsidiary.IncludeID = False
@@ -1452,7 +1452,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboOthInvestmentSubsidiary.MaxLength = Nothing
         Me.cboOthInvestmentSubsidiary.Name = "cboOthInvestmentSubsidiary"
         Me.cboOthInvestmentSubsidiary.OrderBy = Nothing
-        Me.cboOthInvestmentSubsidiary.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.INT
+        Me.cboOthInvestmentSubsidiary.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOthInvestmentSubsidiary.ReturnValue = Nothing
         Me.cboOthInvestmentSubsidiary.RowsPerPage = 0
         Me.cboOthInvestmentSubsidiary.SetQuerry = Nothing
@@ -1478,7 +1478,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboOthInvestmentAssociates.assemblyName = "ObreRix"
         Me.cboOthInvestmentAssociates.BackColor = System.Drawing.Color.Transparent
         Me.cboOthInvestmentAssociates.ConnectionString = Nothing
-        Me.cboOthInvestmentAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboOthInvestmentAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOthInvestmentAssociates.DecimalPoint = 0
         Me.cboOthInvestmentAssociates.IncludeField = Nothing
         Me.cboOthInvestmentAssociates.IncludeID = False
@@ -1487,7 +1487,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboOthInvestmentAssociates.MaxLength = Nothing
         Me.cboOthInvestmentAssociates.Name = "cboOthInvestmentAssociates"
         Me.cboOthInvestmentAssociates.OrderBy = Nothing
-        Me.cboOthInvestmentAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.INT
+        Me.cboOthInvestmentAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOthInvestmentAssociates.ReturnValue = Nothing
         Me.cboOthInvestmentAssociates.RowsPerPage = 0
         Me.cboOthInvestmentAssociates.SetQuerry = Nothing
@@ -1533,7 +1533,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboOthOtherIncome.assemblyName = "ObreRix"
         Me.cboOthOtherIncome.BackColor = System.Drawing.Color.Transparent
         Me.cboOthOtherIncome.ConnectionString = Nothing
-        Me.cboOthOtherIncome.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboOthOtherIncome.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOthOtherIncome.DecimalPoint = 0
         Me.cboOthOtherIncome.IncludeField = Nothing
         Me.cboOthOtherIncome.IncludeID = False
@@ -1542,7 +1542,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboOthOtherIncome.MaxLength = Nothing
         Me.cboOthOtherIncome.Name = "cboOthOtherIncome"
         Me.cboOthOtherIncome.OrderBy = Nothing
-        Me.cboOthOtherIncome.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.INT
+        Me.cboOthOtherIncome.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOthOtherIncome.ReturnValue = Nothing
         Me.cboOthOtherIncome.RowsPerPage = 0
         Me.cboOthOtherIncome.SetQuerry = Nothing
@@ -1762,8 +1762,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthAdjRemeasurementBeforeOCIGrp
         '
-        Me.numOthAdjRemeasurementBeforeOCIGrp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numOthAdjRemeasurementBeforeOCIGrp.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numOthAdjRemeasurementBeforeOCIGrp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOthAdjRemeasurementBeforeOCIGrp.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthAdjRemeasurementBeforeOCIGrp.DecimalPoint = 0
         Me.numOthAdjRemeasurementBeforeOCIGrp.Enabled = False
         Me.numOthAdjRemeasurementBeforeOCIGrp.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1786,8 +1786,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthRecognisedCompLvl
         '
-        Me.numOthRecognisedCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numOthRecognisedCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numOthRecognisedCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOthRecognisedCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRecognisedCompLvl.DecimalPoint = 0
         Me.numOthRecognisedCompLvl.Enabled = False
         Me.numOthRecognisedCompLvl.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1810,8 +1810,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthRemainFVReserveCompLvl
         '
-        Me.numOthRemainFVReserveCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.numOthRemainFVReserveCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numOthRemainFVReserveCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numOthRemainFVReserveCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRemainFVReserveCompLvl.DecimalPoint = 0
         Me.numOthRemainFVReserveCompLvl.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthRemainFVReserveCompLvl.Location = New System.Drawing.Point(432, 179)
@@ -1832,8 +1832,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthRemainTotalRemeasurementOCI
         '
-        Me.numOthRemainTotalRemeasurementOCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numOthRemainTotalRemeasurementOCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numOthRemainTotalRemeasurementOCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOthRemainTotalRemeasurementOCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRemainTotalRemeasurementOCI.DecimalPoint = 0
         Me.numOthRemainTotalRemeasurementOCI.Enabled = False
         Me.numOthRemainTotalRemeasurementOCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1856,8 +1856,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthRemainFVTPLCompCurYear
         '
-        Me.numOthRemainFVTPLCompCurYear.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numOthRemainFVTPLCompCurYear.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numOthRemainFVTPLCompCurYear.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOthRemainFVTPLCompCurYear.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRemainFVTPLCompCurYear.DecimalPoint = 0
         Me.numOthRemainFVTPLCompCurYear.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthRemainFVTPLCompCurYear.Location = New System.Drawing.Point(432, 153)
@@ -1878,8 +1878,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthRemainFVTPLCompBF
         '
-        Me.numOthRemainFVTPLCompBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numOthRemainFVTPLCompBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numOthRemainFVTPLCompBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOthRemainFVTPLCompBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRemainFVTPLCompBF.DecimalPoint = 0
         Me.numOthRemainFVTPLCompBF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthRemainFVTPLCompBF.Location = New System.Drawing.Point(432, 127)
@@ -1909,8 +1909,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthRemainTotalRemeasurementCompany
         '
-        Me.numOthRemainTotalRemeasurementCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numOthRemainTotalRemeasurementCompany.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numOthRemainTotalRemeasurementCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOthRemainTotalRemeasurementCompany.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRemainTotalRemeasurementCompany.DecimalPoint = 0
         Me.numOthRemainTotalRemeasurementCompany.Enabled = False
         Me.numOthRemainTotalRemeasurementCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1924,8 +1924,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthRemainCOI
         '
-        Me.numOthRemainCOI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.numOthRemainCOI.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numOthRemainCOI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numOthRemainCOI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthRemainCOI.DecimalPoint = 0
         Me.numOthRemainCOI.Enabled = False
         Me.numOthRemainCOI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -1939,8 +1939,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthFairValueRemain
         '
-        Me.numOthFairValueRemain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.numOthFairValueRemain.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numOthFairValueRemain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numOthFairValueRemain.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOthFairValueRemain.DecimalPoint = 0
         Me.numOthFairValueRemain.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthFairValueRemain.Location = New System.Drawing.Point(432, 75)
@@ -2170,8 +2170,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOCITaxTotal
         '
-        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numOCITaxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOCITaxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCITaxTotal.DecimalPoint = 0
         Me.numOCITaxTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCITaxTotal.Location = New System.Drawing.Point(474, 289)
@@ -2184,8 +2184,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOCIAmountTotal
         '
-        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numOCIAmountTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOCIAmountTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCIAmountTotal.DecimalPoint = 0
         Me.numOCIAmountTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCIAmountTotal.Location = New System.Drawing.Point(341, 289)
@@ -2244,8 +2244,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOtherGoodwillTax
         '
-        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numOtherGoodwillTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOtherGoodwillTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwillTax.DecimalPoint = 0
         Me.numOtherGoodwillTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOtherGoodwillTax.Location = New System.Drawing.Point(474, 262)
@@ -2257,8 +2257,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numReserveTax
         '
-        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numReserveTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numReserveTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserveTax.DecimalPoint = 0
         Me.numReserveTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numReserveTax.Location = New System.Drawing.Point(474, 235)
@@ -2270,8 +2270,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numWriteOffTax
         '
-        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numWriteOffTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numWriteOffTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOffTax.DecimalPoint = 0
         Me.numWriteOffTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numWriteOffTax.Location = New System.Drawing.Point(474, 208)
@@ -2308,7 +2308,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboOtherGoodwillOCISub.assemblyName = "ValsaNo"
         Me.cboOtherGoodwillOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwillOCISub.ConnectionString = Nothing
-        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwillOCISub.DecimalPoint = 0
         Me.cboOtherGoodwillOCISub.IncludeField = Nothing
         Me.cboOtherGoodwillOCISub.IncludeID = False
@@ -2317,7 +2317,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboOtherGoodwillOCISub.MaxLength = Nothing
         Me.cboOtherGoodwillOCISub.Name = "cboOtherGoodwillOCISub"
         Me.cboOtherGoodwillOCISub.OrderBy = Nothing
-        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.INT
+        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwillOCISub.ReturnValue = Nothing
         Me.cboOtherGoodwillOCISub.RowsPerPage = 0
         Me.cboOtherGoodwillOCISub.SetQuerry = Nothing
@@ -2334,7 +2334,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboReserveOCISub.assemblyName = "ValsaNo"
         Me.cboReserveOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboReserveOCISub.ConnectionString = Nothing
-        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserveOCISub.DecimalPoint = 0
         Me.cboReserveOCISub.IncludeField = Nothing
         Me.cboReserveOCISub.IncludeID = False
@@ -2343,7 +2343,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboReserveOCISub.MaxLength = Nothing
         Me.cboReserveOCISub.Name = "cboReserveOCISub"
         Me.cboReserveOCISub.OrderBy = Nothing
-        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.INT
+        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserveOCISub.ReturnValue = Nothing
         Me.cboReserveOCISub.RowsPerPage = 0
         Me.cboReserveOCISub.SetQuerry = Nothing
@@ -2360,7 +2360,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboWriteOffOCISub.assemblyName = "ValsaNo"
         Me.cboWriteOffOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboWriteOffOCISub.ConnectionString = Nothing
-        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboWriteOffOCISub.DecimalPoint = 0
         Me.cboWriteOffOCISub.IncludeField = Nothing
         Me.cboWriteOffOCISub.IncludeID = False
@@ -2369,7 +2369,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboWriteOffOCISub.MaxLength = Nothing
         Me.cboWriteOffOCISub.Name = "cboWriteOffOCISub"
         Me.cboWriteOffOCISub.OrderBy = Nothing
-        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.INT
+        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboWriteOffOCISub.ReturnValue = Nothing
         Me.cboWriteOffOCISub.RowsPerPage = 0
         Me.cboWriteOffOCISub.SetQuerry = Nothing
@@ -2386,7 +2386,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboOtherGoodwill.assemblyName = "ObreRix"
         Me.cboOtherGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwill.ConnectionString = Nothing
-        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwill.DecimalPoint = 0
         Me.cboOtherGoodwill.IncludeField = Nothing
         Me.cboOtherGoodwill.IncludeID = False
@@ -2395,7 +2395,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboOtherGoodwill.MaxLength = Nothing
         Me.cboOtherGoodwill.Name = "cboOtherGoodwill"
         Me.cboOtherGoodwill.OrderBy = Nothing
-        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.INT
+        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwill.ReturnValue = Nothing
         Me.cboOtherGoodwill.RowsPerPage = 0
         Me.cboOtherGoodwill.SetQuerry = Nothing
@@ -2406,8 +2406,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOtherGoodwill
         '
-        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numOtherGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOtherGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwill.DecimalPoint = 0
         Me.numOtherGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOtherGoodwill.Location = New System.Drawing.Point(341, 262)
@@ -2419,8 +2419,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numReserve
         '
-        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserve.DecimalPoint = 0
         Me.numReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numReserve.Location = New System.Drawing.Point(341, 235)
@@ -2432,8 +2432,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numWriteOff
         '
-        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.NotAllow
-        Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOff.DecimalPoint = 0
         Me.numWriteOff.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numWriteOff.Location = New System.Drawing.Point(341, 208)
@@ -2451,7 +2451,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboReserve.assemblyName = "ObreRix"
         Me.cboReserve.BackColor = System.Drawing.Color.Transparent
         Me.cboReserve.ConnectionString = Nothing
-        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserve.DecimalPoint = 0
         Me.cboReserve.IncludeField = Nothing
         Me.cboReserve.IncludeID = False
@@ -2460,7 +2460,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboReserve.MaxLength = Nothing
         Me.cboReserve.Name = "cboReserve"
         Me.cboReserve.OrderBy = Nothing
-        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.INT
+        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserve.ReturnValue = Nothing
         Me.cboReserve.RowsPerPage = 0
         Me.cboReserve.SetQuerry = Nothing
@@ -2486,7 +2486,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboGoodwill.assemblyName = "ObreRix"
         Me.cboGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboGoodwill.ConnectionString = Nothing
-        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Varchar
+        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGoodwill.DecimalPoint = 0
         Me.cboGoodwill.IncludeField = Nothing
         Me.cboGoodwill.IncludeID = False
@@ -2495,7 +2495,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         Me.cboGoodwill.MaxLength = Nothing
         Me.cboGoodwill.Name = "cboGoodwill"
         Me.cboGoodwill.OrderBy = Nothing
-        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.INT
+        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGoodwill.ReturnValue = Nothing
         Me.cboGoodwill.RowsPerPage = 0
         Me.cboGoodwill.SetQuerry = Nothing
@@ -2719,7 +2719,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthResultFVReserveCompLvl
         '
-        Me.numOthResultFVReserveCompLvl.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.numOthResultFVReserveCompLvl.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultFVReserveCompLvl.Enabled = False
         Me.numOthResultFVReserveCompLvl.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultFVReserveCompLvl.Location = New System.Drawing.Point(638, 106)
@@ -2731,7 +2731,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthResultCOI
         '
-        Me.numOthResultCOI.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.numOthResultCOI.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultCOI.Enabled = False
         Me.numOthResultCOI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultCOI.Location = New System.Drawing.Point(638, 40)
@@ -2754,7 +2754,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthResultRemeasurementShareHeldPriorSubsi
         '
-        Me.numOthResultRemeasurementShareHeldPriorSubsi.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.numOthResultRemeasurementShareHeldPriorSubsi.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultRemeasurementShareHeldPriorSubsi.Enabled = False
         Me.numOthResultRemeasurementShareHeldPriorSubsi.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultRemeasurementShareHeldPriorSubsi.Location = New System.Drawing.Point(638, 173)
@@ -2766,7 +2766,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthResultOtherCI
         '
-        Me.numOthResultOtherCI.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.numOthResultOtherCI.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultOtherCI.Enabled = False
         Me.numOthResultOtherCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultOtherCI.Location = New System.Drawing.Point(638, 151)
@@ -2778,7 +2778,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthResultTotalRemeasurementCompany
         '
-        Me.numOthResultTotalRemeasurementCompany.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.numOthResultTotalRemeasurementCompany.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultTotalRemeasurementCompany.Enabled = False
         Me.numOthResultTotalRemeasurementCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultTotalRemeasurementCompany.Location = New System.Drawing.Point(638, 128)
@@ -2790,7 +2790,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthResultFVTPLCompCurYear
         '
-        Me.numOthResultFVTPLCompCurYear.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.numOthResultFVTPLCompCurYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultFVTPLCompCurYear.Enabled = False
         Me.numOthResultFVTPLCompCurYear.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultFVTPLCompCurYear.Location = New System.Drawing.Point(638, 84)
@@ -2802,7 +2802,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthResultFVTPLCompBF
         '
-        Me.numOthResultFVTPLCompBF.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.numOthResultFVTPLCompBF.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthResultFVTPLCompBF.Enabled = False
         Me.numOthResultFVTPLCompBF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthResultFVTPLCompBF.Location = New System.Drawing.Point(638, 62)
@@ -2814,7 +2814,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numOthFairValueResult
         '
-        Me.numOthFairValueResult.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.numOthFairValueResult.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numOthFairValueResult.Enabled = False
         Me.numOthFairValueResult.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOthFairValueResult.Location = New System.Drawing.Point(638, 18)
@@ -2946,7 +2946,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(645, 402)
@@ -2957,7 +2957,7 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.Varchar
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(508, 402)
@@ -3148,8 +3148,8 @@ Partial Class W_ReMeasureGainLossOthInvPreSubsi
         '
         'numAvrClosingRate
         '
-        Me.numAvrClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Allow
-        Me.numAvrClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numAvrClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numAvrClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAvrClosingRate.DecimalPoint = 7
         Me.numAvrClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAvrClosingRate.Location = New System.Drawing.Point(423, 29)

@@ -112,8 +112,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numAdjRemeasurementBeforeOCIGrp
         '
-        Me.numAdjRemeasurementBeforeOCIGrp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numAdjRemeasurementBeforeOCIGrp.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numAdjRemeasurementBeforeOCIGrp.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numAdjRemeasurementBeforeOCIGrp.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAdjRemeasurementBeforeOCIGrp.DecimalPoint = 0
         Me.numAdjRemeasurementBeforeOCIGrp.Enabled = False
         Me.numAdjRemeasurementBeforeOCIGrp.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -136,8 +136,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numRecognisedCompLvl
         '
-        Me.numRecognisedCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numRecognisedCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numRecognisedCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRecognisedCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRecognisedCompLvl.DecimalPoint = 0
         Me.numRecognisedCompLvl.Enabled = False
         Me.numRecognisedCompLvl.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -160,8 +160,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numRemainFVReserveCompLvl
         '
-        Me.numRemainFVReserveCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.numRemainFVReserveCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numRemainFVReserveCompLvl.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numRemainFVReserveCompLvl.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainFVReserveCompLvl.DecimalPoint = 0
         Me.numRemainFVReserveCompLvl.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainFVReserveCompLvl.Location = New System.Drawing.Point(432, 179)
@@ -191,8 +191,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numRemainPostAcqReserveCurYr
         '
-        Me.numRemainPostAcqReserveCurYr.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numRemainPostAcqReserveCurYr.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numRemainPostAcqReserveCurYr.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainPostAcqReserveCurYr.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainPostAcqReserveCurYr.DecimalPoint = 0
         Me.numRemainPostAcqReserveCurYr.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainPostAcqReserveCurYr.Location = New System.Drawing.Point(432, 257)
@@ -213,8 +213,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numRemainTotalRemeasurementOCI
         '
-        Me.numRemainTotalRemeasurementOCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numRemainTotalRemeasurementOCI.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numRemainTotalRemeasurementOCI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainTotalRemeasurementOCI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainTotalRemeasurementOCI.DecimalPoint = 0
         Me.numRemainTotalRemeasurementOCI.Enabled = False
         Me.numRemainTotalRemeasurementOCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -246,8 +246,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numRemainFVTPLCompCurYear
         '
-        Me.numRemainFVTPLCompCurYear.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numRemainFVTPLCompCurYear.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numRemainFVTPLCompCurYear.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainFVTPLCompCurYear.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainFVTPLCompCurYear.DecimalPoint = 0
         Me.numRemainFVTPLCompCurYear.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainFVTPLCompCurYear.Location = New System.Drawing.Point(432, 153)
@@ -268,8 +268,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numRemainFVTPLCompBF
         '
-        Me.numRemainFVTPLCompBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numRemainFVTPLCompBF.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numRemainFVTPLCompBF.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainFVTPLCompBF.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainFVTPLCompBF.DecimalPoint = 0
         Me.numRemainFVTPLCompBF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainFVTPLCompBF.Location = New System.Drawing.Point(432, 127)
@@ -308,8 +308,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numRemainTotalRemeasurementCompany
         '
-        Me.numRemainTotalRemeasurementCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numRemainTotalRemeasurementCompany.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numRemainTotalRemeasurementCompany.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainTotalRemeasurementCompany.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainTotalRemeasurementCompany.DecimalPoint = 0
         Me.numRemainTotalRemeasurementCompany.Enabled = False
         Me.numRemainTotalRemeasurementCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -323,8 +323,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numRemainFVTPL
         '
-        Me.numRemainFVTPL.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numRemainFVTPL.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numRemainFVTPL.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainFVTPL.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainFVTPL.DecimalPoint = 0
         Me.numRemainFVTPL.Enabled = False
         Me.numRemainFVTPL.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -338,8 +338,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numRemainImpairmentGoodwill
         '
-        Me.numRemainImpairmentGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numRemainImpairmentGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numRemainImpairmentGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainImpairmentGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainImpairmentGoodwill.DecimalPoint = 0
         Me.numRemainImpairmentGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainImpairmentGoodwill.Location = New System.Drawing.Point(432, 283)
@@ -351,8 +351,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numRemainPostAcqReserve
         '
-        Me.numRemainPostAcqReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numRemainPostAcqReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numRemainPostAcqReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numRemainPostAcqReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainPostAcqReserve.DecimalPoint = 0
         Me.numRemainPostAcqReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numRemainPostAcqReserve.Location = New System.Drawing.Point(432, 231)
@@ -364,8 +364,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numRemainCOI
         '
-        Me.numRemainCOI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.numRemainCOI.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numRemainCOI.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numRemainCOI.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numRemainCOI.DecimalPoint = 0
         Me.numRemainCOI.Enabled = False
         Me.numRemainCOI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -379,8 +379,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numFairValueRemain
         '
-        Me.numFairValueRemain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.numFairValueRemain.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numFairValueRemain.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numFairValueRemain.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numFairValueRemain.DecimalPoint = 0
         Me.numFairValueRemain.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numFairValueRemain.Location = New System.Drawing.Point(432, 75)
@@ -638,8 +638,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numOCITaxTotal
         '
-        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numOCITaxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numOCITaxTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOCITaxTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCITaxTotal.DecimalPoint = 0
         Me.numOCITaxTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCITaxTotal.Location = New System.Drawing.Point(474, 289)
@@ -652,8 +652,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numOCIAmountTotal
         '
-        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numOCIAmountTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numOCIAmountTotal.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOCIAmountTotal.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOCIAmountTotal.DecimalPoint = 0
         Me.numOCIAmountTotal.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOCIAmountTotal.Location = New System.Drawing.Point(341, 289)
@@ -712,8 +712,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numOtherGoodwillTax
         '
-        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numOtherGoodwillTax.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numOtherGoodwillTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numOtherGoodwillTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwillTax.DecimalPoint = 0
         Me.numOtherGoodwillTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOtherGoodwillTax.Location = New System.Drawing.Point(474, 262)
@@ -725,8 +725,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numReserveTax
         '
-        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numReserveTax.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numReserveTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numReserveTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserveTax.DecimalPoint = 0
         Me.numReserveTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numReserveTax.Location = New System.Drawing.Point(474, 235)
@@ -738,8 +738,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'numWriteOffTax
         '
-        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Positive
-        Me.numWriteOffTax.DataType = DrateTix.FMerge_NumberBox.intDataType.DECIMALS
+        Me.numWriteOffTax.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
+        Me.numWriteOffTax.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOffTax.DecimalPoint = 0
         Me.numWriteOffTax.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numWriteOffTax.Location = New System.Drawing.Point(474, 208)
@@ -776,7 +776,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboOtherGoodwillOCISub.assemblyName = "ValsaNo"
         Me.cboOtherGoodwillOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwillOCISub.ConnectionString = Nothing
-        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Regular
+        Me.cboOtherGoodwillOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwillOCISub.DecimalPoint = 0
         Me.cboOtherGoodwillOCISub.IncludeField = Nothing
         Me.cboOtherGoodwillOCISub.IncludeID = False
@@ -785,7 +785,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboOtherGoodwillOCISub.MaxLength = Nothing
         Me.cboOtherGoodwillOCISub.Name = "cboOtherGoodwillOCISub"
         Me.cboOtherGoodwillOCISub.OrderBy = Nothing
-        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Manual
+        Me.cboOtherGoodwillOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwillOCISub.ReturnValue = Nothing
         Me.cboOtherGoodwillOCISub.RowsPerPage = 0
         Me.cboOtherGoodwillOCISub.SetQuerry = Nothing
@@ -802,7 +802,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboReserveOCISub.assemblyName = "ValsaNo"
         Me.cboReserveOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboReserveOCISub.ConnectionString = Nothing
-        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Regular
+        Me.cboReserveOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserveOCISub.DecimalPoint = 0
         Me.cboReserveOCISub.IncludeField = Nothing
         Me.cboReserveOCISub.IncludeID = False
@@ -811,7 +811,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboReserveOCISub.MaxLength = Nothing
         Me.cboReserveOCISub.Name = "cboReserveOCISub"
         Me.cboReserveOCISub.OrderBy = Nothing
-        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Manual
+        Me.cboReserveOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserveOCISub.ReturnValue = Nothing
         Me.cboReserveOCISub.RowsPerPage = 0
         Me.cboReserveOCISub.SetQuerry = Nothing
@@ -828,7 +828,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboWriteOffOCISub.assemblyName = "ValsaNo"
         Me.cboWriteOffOCISub.BackColor = System.Drawing.Color.Transparent
         Me.cboWriteOffOCISub.ConnectionString = Nothing
-        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.Regular
+        Me.cboWriteOffOCISub.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboWriteOffOCISub.DecimalPoint = 0
         Me.cboWriteOffOCISub.IncludeField = Nothing
         Me.cboWriteOffOCISub.IncludeID = False
@@ -837,7 +837,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboWriteOffOCISub.MaxLength = Nothing
         Me.cboWriteOffOCISub.Name = "cboWriteOffOCISub"
         Me.cboWriteOffOCISub.OrderBy = Nothing
-        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Manual
+        Me.cboWriteOffOCISub.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboWriteOffOCISub.ReturnValue = Nothing
         Me.cboWriteOffOCISub.RowsPerPage = 0
         Me.cboWriteOffOCISub.SetQuerry = Nothing
@@ -854,7 +854,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboOtherGoodwill.assemblyName = "ObreRix"
         Me.cboOtherGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherGoodwill.ConnectionString = Nothing
-        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Regular
+        Me.cboOtherGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherGoodwill.DecimalPoint = 0
         Me.cboOtherGoodwill.IncludeField = Nothing
         Me.cboOtherGoodwill.IncludeID = False

@@ -9,7 +9,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponentPart3()
         Me.cboOtherGoodwill.Name = "cboOtherGoodwill"
         Me.cboOtherGoodwill.OrderBy = Nothing
-        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.No_Querry
+        Me.cboOtherGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherGoodwill.ReturnValue = Nothing
         Me.cboOtherGoodwill.RowsPerPage = 0
         Me.cboOtherGoodwill.SetQuerry = Nothing
@@ -17,8 +17,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboOtherGoodwill.StarRankingField = Nothing
         Me.cboOtherGoodwill.TabIndex = 27
         Me.cboOtherGoodwill.WhereClause = Nothing
-        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numOtherGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numOtherGoodwill.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numOtherGoodwill.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numOtherGoodwill.DecimalPoint = 0
         Me.numOtherGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numOtherGoodwill.Location = New System.Drawing.Point(341, 262)
@@ -27,8 +27,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.numOtherGoodwill.TabIndex = 29
         Me.numOtherGoodwill.Text = "0"
         Me.numOtherGoodwill.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numReserve.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numReserve.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numReserve.DecimalPoint = 0
         Me.numReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numReserve.Location = New System.Drawing.Point(341, 235)
@@ -37,8 +37,8 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.numReserve.TabIndex = 23
         Me.numReserve.Text = "0"
         Me.numReserve.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.AllowNegative
-        Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.Number
+        Me.numWriteOff.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.numWriteOff.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numWriteOff.DecimalPoint = 0
         Me.numWriteOff.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numWriteOff.Location = New System.Drawing.Point(341, 208)
@@ -53,7 +53,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboReserve.assemblyName = "ObreRix"
         Me.cboReserve.BackColor = System.Drawing.Color.Transparent
         Me.cboReserve.ConnectionString = Nothing
-        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.Number
+        Me.cboReserve.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboReserve.DecimalPoint = 0
         Me.cboReserve.IncludeField = Nothing
         Me.cboReserve.IncludeID = False
@@ -62,7 +62,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboReserve.MaxLength = Nothing
         Me.cboReserve.Name = "cboReserve"
         Me.cboReserve.OrderBy = Nothing
-        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.No_Querry
+        Me.cboReserve.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboReserve.ReturnValue = Nothing
         Me.cboReserve.RowsPerPage = 0
         Me.cboReserve.SetQuerry = Nothing
@@ -82,7 +82,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboGoodwill.assemblyName = "ObreRix"
         Me.cboGoodwill.BackColor = System.Drawing.Color.Transparent
         Me.cboGoodwill.ConnectionString = Nothing
-        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.Number
+        Me.cboGoodwill.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGoodwill.DecimalPoint = 0
         Me.cboGoodwill.IncludeField = Nothing
         Me.cboGoodwill.IncludeID = False
@@ -91,7 +91,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboGoodwill.MaxLength = Nothing
         Me.cboGoodwill.Name = "cboGoodwill"
         Me.cboGoodwill.OrderBy = Nothing
-        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.No_Querry
+        Me.cboGoodwill.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGoodwill.ReturnValue = Nothing
         Me.cboGoodwill.RowsPerPage = 0
         Me.cboGoodwill.SetQuerry = Nothing
@@ -270,7 +270,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.lblResultFVReserveCompLvl.Size = New System.Drawing.Size(273, 15)
         Me.lblResultFVReserveCompLvl.TabIndex = 10
         Me.lblResultFVReserveCompLvl.Text = "Less: Fair value reserve at holding company level"
-        Me.numResultFVReserveCompLvl.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.numResultFVReserveCompLvl.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultFVReserveCompLvl.Enabled = False
         Me.numResultFVReserveCompLvl.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultFVReserveCompLvl.Location = New System.Drawing.Point(638, 106)
@@ -279,7 +279,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.numResultFVReserveCompLvl.TabIndex = 11
         Me.numResultFVReserveCompLvl.TabStop = False
         Me.numResultFVReserveCompLvl.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numResultCOI.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.numResultCOI.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultCOI.Enabled = False
         Me.numResultCOI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultCOI.Location = New System.Drawing.Point(638, 40)
@@ -309,7 +309,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.lblResultFVTPL.Size = New System.Drawing.Size(315, 15)
         Me.lblResultFVTPL.TabIndex = 20
         Me.lblResultFVTPL.Text = "Add: Fair value gain/(loss) (FVTPL) plus fair value reserve"
-        Me.numResultRemeasurementShareHeldPriorSubsi.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.numResultRemeasurementShareHeldPriorSubsi.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultRemeasurementShareHeldPriorSubsi.Enabled = False
         Me.numResultRemeasurementShareHeldPriorSubsi.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultRemeasurementShareHeldPriorSubsi.Location = New System.Drawing.Point(638, 260)
@@ -318,7 +318,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.numResultRemeasurementShareHeldPriorSubsi.TabIndex = 25
         Me.numResultRemeasurementShareHeldPriorSubsi.TabStop = False
         Me.numResultRemeasurementShareHeldPriorSubsi.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numResultOtherCI.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.numResultOtherCI.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultOtherCI.Enabled = False
         Me.numResultOtherCI.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultOtherCI.Location = New System.Drawing.Point(638, 238)
@@ -327,7 +327,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.numResultOtherCI.TabIndex = 23
         Me.numResultOtherCI.TabStop = False
         Me.numResultOtherCI.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numResultFVTPL.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.numResultFVTPL.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultFVTPL.Enabled = False
         Me.numResultFVTPL.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultFVTPL.Location = New System.Drawing.Point(638, 216)
@@ -336,7 +336,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.numResultFVTPL.TabIndex = 21
         Me.numResultFVTPL.TabStop = False
         Me.numResultFVTPL.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numResultImpairmentGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.numResultImpairmentGoodwill.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultImpairmentGoodwill.Enabled = False
         Me.numResultImpairmentGoodwill.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultImpairmentGoodwill.Location = New System.Drawing.Point(638, 194)
@@ -345,7 +345,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.numResultImpairmentGoodwill.TabIndex = 19
         Me.numResultImpairmentGoodwill.TabStop = False
         Me.numResultImpairmentGoodwill.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numResultPostAcqReserveCurYr.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.numResultPostAcqReserveCurYr.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultPostAcqReserveCurYr.Enabled = False
         Me.numResultPostAcqReserveCurYr.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultPostAcqReserveCurYr.Location = New System.Drawing.Point(638, 172)
@@ -354,7 +354,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.numResultPostAcqReserveCurYr.TabIndex = 17
         Me.numResultPostAcqReserveCurYr.TabStop = False
         Me.numResultPostAcqReserveCurYr.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numResultPostAcqReserve.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.numResultPostAcqReserve.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultPostAcqReserve.Enabled = False
         Me.numResultPostAcqReserve.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultPostAcqReserve.Location = New System.Drawing.Point(638, 150)
@@ -363,7 +363,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.numResultPostAcqReserve.TabIndex = 15
         Me.numResultPostAcqReserve.TabStop = False
         Me.numResultPostAcqReserve.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numResultTotalRemeasurementCompany.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.numResultTotalRemeasurementCompany.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultTotalRemeasurementCompany.Enabled = False
         Me.numResultTotalRemeasurementCompany.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultTotalRemeasurementCompany.Location = New System.Drawing.Point(638, 128)
@@ -372,7 +372,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.numResultTotalRemeasurementCompany.TabIndex = 13
         Me.numResultTotalRemeasurementCompany.TabStop = False
         Me.numResultTotalRemeasurementCompany.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numResultFVTPLCompCurYear.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.numResultFVTPLCompCurYear.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultFVTPLCompCurYear.Enabled = False
         Me.numResultFVTPLCompCurYear.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultFVTPLCompCurYear.Location = New System.Drawing.Point(638, 84)
@@ -381,7 +381,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.numResultFVTPLCompCurYear.TabIndex = 9
         Me.numResultFVTPLCompCurYear.TabStop = False
         Me.numResultFVTPLCompCurYear.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numResultFVTPLCompBF.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.numResultFVTPLCompBF.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numResultFVTPLCompBF.Enabled = False
         Me.numResultFVTPLCompBF.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numResultFVTPLCompBF.Location = New System.Drawing.Point(638, 62)
@@ -390,7 +390,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.numResultFVTPLCompBF.TabIndex = 7
         Me.numResultFVTPLCompBF.TabStop = False
         Me.numResultFVTPLCompBF.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.numFairValueResult.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.numFairValueResult.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.numFairValueResult.Enabled = False
         Me.numFairValueResult.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numFairValueResult.Location = New System.Drawing.Point(638, 18)
@@ -503,7 +503,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.Label123.Size = New System.Drawing.Size(146, 16)
         Me.Label123.TabIndex = 27
         Me.Label123.Text = "Journal Entry Result"
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(645, 402)
@@ -511,7 +511,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.txtTotalCredit.Size = New System.Drawing.Size(125, 21)
         Me.txtTotalCredit.TabIndex = 33
         Me.txtTotalCredit.TabStop = False
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.Number
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(508, 402)

@@ -52,7 +52,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         Me.numShareholding.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
         Me.numShareholding.BackColor = System.Drawing.Color.White
-        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.SmallDec
+        Me.numShareholding.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numShareholding.DecimalPoint = 7
         Me.numShareholding.Enabled = False
         Me.numShareholding.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -261,7 +261,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         Me.numCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numCost.BackColor = System.Drawing.Color.White
-        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.SmallDec
+        Me.numCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numCost.DecimalPoint = 7
         Me.numCost.Enabled = False
         Me.numCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -287,7 +287,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         Me.numSharePurchase.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numSharePurchase.BackColor = System.Drawing.Color.White
-        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.SmallDec
+        Me.numSharePurchase.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numSharePurchase.DecimalPoint = 7
         Me.numSharePurchase.Enabled = False
         Me.numSharePurchase.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -303,7 +303,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         Me.numInvestmentCost.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.No
         Me.numInvestmentCost.BackColor = System.Drawing.Color.White
-        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.SmallDec
+        Me.numInvestmentCost.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numInvestmentCost.DecimalPoint = 7
         Me.numInvestmentCost.Enabled = False
         Me.numInvestmentCost.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -516,7 +516,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Number
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -525,7 +525,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.CompleteView
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -536,7 +536,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'txtOCIEntry
         '
-        Me.txtOCIEntry.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtOCIEntry.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtOCIEntry.Location = New System.Drawing.Point(207, 287)
         Me.txtOCIEntry.MaxLength = 100
         Me.txtOCIEntry.Name = "txtOCIEntry"
@@ -566,7 +566,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         '
         'txtJournal
         '
-        Me.txtJournal.DataType = DrateTix.FMerge_TextBox.intDataType.Text
+        Me.txtJournal.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtJournal.Location = New System.Drawing.Point(207, 260)
         Me.txtJournal.MaxLength = 100
         Me.txtJournal.Name = "txtJournal"
@@ -620,7 +620,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Number
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -629,7 +629,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SetQuerry
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -657,7 +657,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.Number
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -666,7 +666,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.CompleteView
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing

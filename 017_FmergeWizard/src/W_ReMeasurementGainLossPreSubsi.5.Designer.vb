@@ -172,7 +172,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         'numAvrClosingRate
         '
         Me.numAvrClosingRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
-        Me.numAvrClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Numeric
+        Me.numAvrClosingRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.numAvrClosingRate.DecimalPoint = 7
         Me.numAvrClosingRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.numAvrClosingRate.Location = New System.Drawing.Point(423, 29)

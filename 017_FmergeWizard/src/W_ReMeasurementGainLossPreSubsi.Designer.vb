@@ -494,7 +494,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboShareOfTax.assemblyName = "ObreRix"
         Me.cboShareOfTax.BackColor = System.Drawing.Color.Transparent
         Me.cboShareOfTax.ConnectionString = Nothing
-        Me.cboShareOfTax.DataType = DrateTix.FMerge_LookUp.intDataType.NumberDataType
+        Me.cboShareOfTax.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboShareOfTax.DecimalPoint = 0
         Me.cboShareOfTax.IncludeField = Nothing
         Me.cboShareOfTax.IncludeID = False
@@ -503,7 +503,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboShareOfTax.MaxLength = Nothing
         Me.cboShareOfTax.Name = "cboShareOfTax"
         Me.cboShareOfTax.OrderBy = Nothing
-        Me.cboShareOfTax.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasedOnModule
+        Me.cboShareOfTax.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboShareOfTax.ReturnValue = Nothing
         Me.cboShareOfTax.RowsPerPage = 0
         Me.cboShareOfTax.SetQuerry = Nothing
@@ -529,7 +529,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboInvestmentSubsidiary.assemblyName = "ObreRix"
         Me.cboInvestmentSubsidiary.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestmentSubsidiary.ConnectionString = Nothing
-        Me.cboInvestmentSubsidiary.DataType = DrateTix.FMerge_LookUp.intDataType.NumberDataType
+        Me.cboInvestmentSubsidiary.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestmentSubsidiary.DecimalPoint = 0
         Me.cboInvestmentSubsidiary.IncludeField = Nothing
         Me.cboInvestmentSubsidiary.IncludeID = False
@@ -538,7 +538,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboInvestmentSubsidiary.MaxLength = Nothing
         Me.cboInvestmentSubsidiary.Name = "cboInvestmentSubsidiary"
         Me.cboInvestmentSubsidiary.OrderBy = Nothing
-        Me.cboInvestmentSubsidiary.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasedOnModule
+        Me.cboInvestmentSubsidiary.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestmentSubsidiary.ReturnValue = Nothing
         Me.cboInvestmentSubsidiary.RowsPerPage = 0
         Me.cboInvestmentSubsidiary.SetQuerry = Nothing
@@ -564,7 +564,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboOCIAccCode.assemblyName = "ObreRix"
         Me.cboOCIAccCode.BackColor = System.Drawing.Color.Transparent
         Me.cboOCIAccCode.ConnectionString = Nothing
-        Me.cboOCIAccCode.DataType = DrateTix.FMerge_LookUp.intDataType.NumberDataType
+        Me.cboOCIAccCode.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOCIAccCode.DecimalPoint = 0
         Me.cboOCIAccCode.IncludeField = Nothing
         Me.cboOCIAccCode.IncludeID = False
@@ -573,7 +573,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboOCIAccCode.MaxLength = Nothing
         Me.cboOCIAccCode.Name = "cboOCIAccCode"
         Me.cboOCIAccCode.OrderBy = Nothing
-        Me.cboOCIAccCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasedOnModule
+        Me.cboOCIAccCode.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOCIAccCode.ReturnValue = Nothing
         Me.cboOCIAccCode.RowsPerPage = 0
         Me.cboOCIAccCode.SetQuerry = Nothing
@@ -619,7 +619,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboShareOfResult.assemblyName = "ObreRix"
         Me.cboShareOfResult.BackColor = System.Drawing.Color.Transparent
         Me.cboShareOfResult.ConnectionString = Nothing
-        Me.cboShareOfResult.DataType = DrateTix.FMerge_LookUp.intDataType.NumberDataType
+        Me.cboShareOfResult.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboShareOfResult.DecimalPoint = 0
         Me.cboShareOfResult.IncludeField = Nothing
         Me.cboShareOfResult.IncludeID = False
@@ -628,7 +628,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboShareOfResult.MaxLength = Nothing
         Me.cboShareOfResult.Name = "cboShareOfResult"
         Me.cboShareOfResult.OrderBy = Nothing
-        Me.cboShareOfResult.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasedOnModule
+        Me.cboShareOfResult.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboShareOfResult.ReturnValue = Nothing
         Me.cboShareOfResult.RowsPerPage = 0
         Me.cboShareOfResult.SetQuerry = Nothing
@@ -675,7 +675,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboFairValueGainLoss.assemblyName = "ObreRix"
         Me.cboFairValueGainLoss.BackColor = System.Drawing.Color.Transparent
         Me.cboFairValueGainLoss.ConnectionString = Nothing
-        Me.cboFairValueGainLoss.DataType = DrateTix.FMerge_LookUp.intDataType.NumberDataType
+        Me.cboFairValueGainLoss.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboFairValueGainLoss.DecimalPoint = 0
         Me.cboFairValueGainLoss.IncludeField = Nothing
         Me.cboFairValueGainLoss.IncludeID = False
@@ -684,7 +684,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboFairValueGainLoss.MaxLength = Nothing
         Me.cboFairValueGainLoss.Name = "cboFairValueGainLoss"
         Me.cboFairValueGainLoss.OrderBy = Nothing
-        Me.cboFairValueGainLoss.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasedOnModule
+        Me.cboFairValueGainLoss.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboFairValueGainLoss.ReturnValue = Nothing
         Me.cboFairValueGainLoss.RowsPerPage = 0
         Me.cboFairValueGainLoss.SetQuerry = Nothing
@@ -710,7 +710,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboInvestmentAssociates.assemblyName = "ObreRix"
         Me.cboInvestmentAssociates.BackColor = System.Drawing.Color.Transparent
         Me.cboInvestmentAssociates.ConnectionString = Nothing
-        Me.cboInvestmentAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.NumberDataType
+        Me.cboInvestmentAssociates.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboInvestmentAssociates.DecimalPoint = 0
         Me.cboInvestmentAssociates.IncludeField = Nothing
         Me.cboInvestmentAssociates.IncludeID = False
@@ -719,7 +719,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboInvestmentAssociates.MaxLength = Nothing
         Me.cboInvestmentAssociates.Name = "cboInvestmentAssociates"
         Me.cboInvestmentAssociates.OrderBy = Nothing
-        Me.cboInvestmentAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasedOnModule
+        Me.cboInvestmentAssociates.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboInvestmentAssociates.ReturnValue = Nothing
         Me.cboInvestmentAssociates.RowsPerPage = 0
         Me.cboInvestmentAssociates.SetQuerry = Nothing
@@ -786,7 +786,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboOtherIncome.assemblyName = "ObreRix"
         Me.cboOtherIncome.BackColor = System.Drawing.Color.Transparent
         Me.cboOtherIncome.ConnectionString = Nothing
-        Me.cboOtherIncome.DataType = DrateTix.FMerge_LookUp.intDataType.NumberDataType
+        Me.cboOtherIncome.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboOtherIncome.DecimalPoint = 0
         Me.cboOtherIncome.IncludeField = Nothing
         Me.cboOtherIncome.IncludeID = False
@@ -795,7 +795,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboOtherIncome.MaxLength = Nothing
         Me.cboOtherIncome.Name = "cboOtherIncome"
         Me.cboOtherIncome.OrderBy = Nothing
-        Me.cboOtherIncome.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasedOnModule
+        Me.cboOtherIncome.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboOtherIncome.ReturnValue = Nothing
         Me.cboOtherIncome.RowsPerPage = 0
         Me.cboOtherIncome.SetQuerry = Nothing
@@ -821,7 +821,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboAccImpairment.assemblyName = "ObreRix"
         Me.cboAccImpairment.BackColor = System.Drawing.Color.Transparent
         Me.cboAccImpairment.ConnectionString = Nothing
-        Me.cboAccImpairment.DataType = DrateTix.FMerge_LookUp.intDataType.NumberDataType
+        Me.cboAccImpairment.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboAccImpairment.DecimalPoint = 0
         Me.cboAccImpairment.IncludeField = Nothing
         Me.cboAccImpairment.IncludeID = False
@@ -830,7 +830,7 @@ Partial Class W_ReMeasurementGainLossPreSubsi
         Me.cboAccImpairment.MaxLength = Nothing
         Me.cboAccImpairment.Name = "cboAccImpairment"
         Me.cboAccImpairment.OrderBy = Nothing
-        Me.cboAccImpairment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.BasedOnModule
+        Me.cboAccImpairment.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboAccImpairment.ReturnValue = Nothing
         Me.cboAccImpairment.RowsPerPage = 0
         Me.cboAccImpairment.SetQuerry = Nothing

@@ -311,7 +311,7 @@ Partial Class W_ReversalNCI
         '
         'txtVariance
         '
-        Me.txtVariance.DataType = DrateTix.FMerge_TextBox.intDataType.DTnumber
+        Me.txtVariance.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtVariance.Enabled = False
         Me.txtVariance.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtVariance.Location = New System.Drawing.Point(635, 379)
@@ -322,7 +322,7 @@ Partial Class W_ReversalNCI
         '
         'txtTotalCredit
         '
-        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.DTnumber
+        Me.txtTotalCredit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalCredit.Enabled = False
         Me.txtTotalCredit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalCredit.Location = New System.Drawing.Point(635, 352)
@@ -333,7 +333,7 @@ Partial Class W_ReversalNCI
         '
         'txtTotalDebit
         '
-        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.DTnumber
+        Me.txtTotalDebit.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtTotalDebit.Enabled = False
         Me.txtTotalDebit.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtTotalDebit.Location = New System.Drawing.Point(493, 352)
@@ -513,7 +513,7 @@ Partial Class W_ReversalNCI
         '
         'txtAggregateCode
         '
-        Me.txtAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.DTnumber
+        Me.txtAggregateCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode.Location = New System.Drawing.Point(108, 58)
         Me.txtAggregateCode.Name = "txtAggregateCode"
         Me.txtAggregateCode.Size = New System.Drawing.Size(195, 21)
@@ -712,7 +712,7 @@ Partial Class W_ReversalNCI
         '
         'txtAggregateCode2
         '
-        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.DTnumber
+        Me.txtAggregateCode2.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtAggregateCode2.Location = New System.Drawing.Point(179, 161)
         Me.txtAggregateCode2.MaxLength = 100
         Me.txtAggregateCode2.Name = "txtAggregateCode2"
@@ -737,7 +737,7 @@ Partial Class W_ReversalNCI
         Me.cboNCI.assemblyName = Nothing
         Me.cboNCI.BackColor = System.Drawing.Color.Transparent
         Me.cboNCI.ConnectionString = Nothing
-        Me.cboNCI.DataType = DrateTix.FMerge_LookUp.intDataType.dtString
+        Me.cboNCI.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboNCI.DecimalPoint = 0
         Me.cboNCI.IncludeField = Nothing
         Me.cboNCI.IncludeID = False
@@ -746,7 +746,7 @@ Partial Class W_ReversalNCI
         Me.cboNCI.MaxLength = Nothing
         Me.cboNCI.Name = "cboNCI"
         Me.cboNCI.OrderBy = Nothing
-        Me.cboNCI.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookupTable
+        Me.cboNCI.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboNCI.ReturnValue = Nothing
         Me.cboNCI.RowsPerPage = 0
         Me.cboNCI.SetQuerry = Nothing
@@ -794,7 +794,7 @@ Partial Class W_ReversalNCI
         Me.cboGroup.assemblyName = Nothing
         Me.cboGroup.BackColor = System.Drawing.Color.Transparent
         Me.cboGroup.ConnectionString = Nothing
-        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.dtString
+        Me.cboGroup.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboGroup.DecimalPoint = 0
         Me.cboGroup.IncludeField = Nothing
         Me.cboGroup.IncludeID = False
@@ -803,7 +803,7 @@ Partial Class W_ReversalNCI
         Me.cboGroup.MaxLength = Nothing
         Me.cboGroup.Name = "cboGroup"
         Me.cboGroup.OrderBy = Nothing
-        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookupTable
+        Me.cboGroup.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboGroup.ReturnValue = Nothing
         Me.cboGroup.RowsPerPage = 0
         Me.cboGroup.SetQuerry = Nothing
@@ -820,7 +820,7 @@ Partial Class W_ReversalNCI
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.dtString
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -829,7 +829,7 @@ Partial Class W_ReversalNCI
         Me.cboEntity.MaxLength = Nothing
         Me.cboEntity.Name = "cboEntity"
         Me.cboEntity.OrderBy = Nothing
-        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.LookupTable
+        Me.cboEntity.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboEntity.ReturnValue = Nothing
         Me.cboEntity.RowsPerPage = 0
         Me.cboEntity.SetQuerry = Nothing
@@ -876,7 +876,7 @@ Partial Class W_ReversalNCI
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.dtString
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -885,7 +885,7 @@ Partial Class W_ReversalNCI
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.SQLview
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing

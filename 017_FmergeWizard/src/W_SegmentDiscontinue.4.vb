@@ -31,7 +31,7 @@ Partial Public Class W_SegmentDiscontinue
         log_entity_desc = dgvSegmentImport.CurrentRow.Cells(6).Value
         log_type_desc = dgvSegmentImport.CurrentRow.Cells(4).Value
         log_redirect = dgvSegmentImport.CurrentRow.Cells(5).Value
-        log_entity_main_code = cboEntity.get_Text("Fin_Entity_Main_Code")
+        log_entity_main_code = cboEntity.Text("Fin_Entity_Main_Code")
 
         ' The message names the clicked column's header and the row's Description, and it is built
         ' for every click even when no check fails.
@@ -48,7 +48,7 @@ Partial Public Class W_SegmentDiscontinue
                 'Check Unallocated and Unclassified by Business Segment
                 If pclsWProcessOBTB.gf_CheckUnClassifiedUnallocated(strCodeUC, dgvSegmentImport.CurrentRow.Cells("COA_Code").Value) = False Then
                     ' The period is read only when a dialog is about to open.
-                    log_period_code = cboPeriod.get_Text("Fin_Period_Code")
+                    log_period_code = cboPeriod.Text("Fin_Period_Code")
                     frmTrx_DisSeg_Industries = New Trx_DisSeg_Industries(log_data_type, _
                                                                    log_entity_main_code, _
                                                                    log_type_desc, _
@@ -66,7 +66,7 @@ Partial Public Class W_SegmentDiscontinue
                 'Checking Unallocated & Unclassified by Customer Location
                 strCodeUC = "CustomerLocation"
                 If pclsWProcessOBTB.gf_CheckUnClassifiedUnallocated(strCodeUC, dgvSegmentImport.CurrentRow.Cells("COA_Code").Value) = False Then
-                    log_period_code = cboPeriod.get_Text("Fin_Period_Code")
+                    log_period_code = cboPeriod.Text("Fin_Period_Code")
                     frmTrx_DisSeg_Customer = New Trx_DisSeg_Customer(log_data_type, _
                                                                   log_entity_main_code, _
                                                                   log_type_desc, _
@@ -83,7 +83,7 @@ Partial Public Class W_SegmentDiscontinue
                 'Checking Unallocated & Unclassified by Customer Assets
                 strCodeUC = "CustomerAssets"
                 If pclsWProcessOBTB.gf_CheckUnClassifiedUnallocated(strCodeUC, dgvSegmentImport.CurrentRow.Cells("COA_Code").Value) = False Then
-                    log_period_code = cboPeriod.get_Text("Fin_Period_Code")
+                    log_period_code = cboPeriod.Text("Fin_Period_Code")
                     frmTrx_DisSeg_Assets = New Trx_DisSeg_Assets(log_data_type, _
                                                                 log_entity_main_code, _
                                                                 log_type_desc, _

@@ -251,7 +251,7 @@ Partial Class W_SegmentDiscontinue
         Me.cboDescription.assemblyName = ""
         Me.cboDescription.BackColor = System.Drawing.Color.Transparent
         Me.cboDescription.ConnectionString = Nothing
-        Me.cboDescription.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboDescription.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboDescription.DecimalPoint = 0
         Me.cboDescription.IncludeField = Nothing
         Me.cboDescription.IncludeID = False
@@ -322,7 +322,7 @@ Partial Class W_SegmentDiscontinue
         '
         'txtLocation
         '
-        Me.txtLocation.DataType = DrateTix.FMerge_TextBox.intDataType.Normal
+        Me.txtLocation.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtLocation.Location = New System.Drawing.Point(179, 24)
         Me.txtLocation.Name = "txtLocation"
         Me.txtLocation.Size = New System.Drawing.Size(340, 21)
@@ -444,7 +444,7 @@ Partial Class W_SegmentDiscontinue
         Me.Fmerge_DropDownPanel.BackgroundImage = False
         Me.Fmerge_DropDownPanel.BackgroundImageLayout = False
         Me.Fmerge_DropDownPanel.BorderStyle = False
-        Me.Fmerge_DropDownPanel.ButtonShape = DrateTix.Fmerge_DropDownPanel.eButtonShape.Arrow
+        Me.Fmerge_DropDownPanel.ButtonShape = DrateTix.Fmerge_DropDownPanel.eButtonShape.Square
         Me.Fmerge_DropDownPanel.Controls.Add(Me.dgvForex)
         Me.Fmerge_DropDownPanel.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Fmerge_DropDownPanel.ForeColor = System.Drawing.SystemColors.HotTrack
@@ -461,10 +461,10 @@ Partial Class W_SegmentDiscontinue
         Me.Fmerge_DropDownPanel.PanelBorderColor = System.Drawing.Color.Transparent
         Me.Fmerge_DropDownPanel.PanelGradientType = DrateTix.Fmerge_DropDownPanel.eGradientType.LeftToRight
         Me.Fmerge_DropDownPanel.PanelSize = New System.Drawing.Size(525, 105)
-        Me.Fmerge_DropDownPanel.PushPinState = DrateTix.Fmerge_DropDownPanel.ePushPinState.PushPinNormal
+        Me.Fmerge_DropDownPanel.PushPinState = DrateTix.Fmerge_DropDownPanel.ePushPinState.UnPin
         Me.Fmerge_DropDownPanel.ShowPushPin = False
         Me.Fmerge_DropDownPanel.Size = New System.Drawing.Size(525, 126)
-        Me.Fmerge_DropDownPanel.StartUpState = DrateTix.Fmerge_DropDownPanel.eStartUpState.ShowExpanded
+        Me.Fmerge_DropDownPanel.StartUpState = DrateTix.Fmerge_DropDownPanel.eStartUpState.Expanded
         Me.Fmerge_DropDownPanel.TabIndex = 29
         Me.Fmerge_DropDownPanel.Text = "Please enter forex rate"
         Me.Fmerge_DropDownPanel.TextBoxBackColorA = System.Drawing.Color.Transparent
@@ -534,8 +534,8 @@ Partial Class W_SegmentDiscontinue
         '
         'txtPLCurRate
         '
-        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtPLCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtPLCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtPLCurRate.DecimalPoint = 13
         Me.txtPLCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtPLCurRate.Location = New System.Drawing.Point(375, 67)
@@ -547,7 +547,7 @@ Partial Class W_SegmentDiscontinue
         '
         'txtPLCurDesc
         '
-        Me.txtPLCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Normal
+        Me.txtPLCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPLCurDesc.Enabled = False
         Me.txtPLCurDesc.Location = New System.Drawing.Point(224, 68)
         Me.txtPLCurDesc.Name = "txtPLCurDesc"
@@ -557,7 +557,7 @@ Partial Class W_SegmentDiscontinue
         '
         'txtPLCurCode
         '
-        Me.txtPLCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.Normal
+        Me.txtPLCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtPLCurCode.Enabled = False
         Me.txtPLCurCode.Location = New System.Drawing.Point(157, 68)
         Me.txtPLCurCode.Name = "txtPLCurCode"
@@ -567,8 +567,8 @@ Partial Class W_SegmentDiscontinue
         '
         'txtCurRate
         '
-        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Negative
-        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Amount
+        Me.txtCurRate.AllowNegative = DrateTix.FMerge_NumberBox.intNegative.Yes
+        Me.txtCurRate.DataType = DrateTix.FMerge_NumberBox.intDataType.Decimal
         Me.txtCurRate.DecimalPoint = 13
         Me.txtCurRate.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtCurRate.Location = New System.Drawing.Point(375, 33)
@@ -580,7 +580,7 @@ Partial Class W_SegmentDiscontinue
         '
         'txtCurDesc
         '
-        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.Normal
+        Me.txtCurDesc.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurDesc.Enabled = False
         Me.txtCurDesc.Location = New System.Drawing.Point(224, 33)
         Me.txtCurDesc.Name = "txtCurDesc"
@@ -590,7 +590,7 @@ Partial Class W_SegmentDiscontinue
         '
         'txtCurCode
         '
-        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.Normal
+        Me.txtCurCode.DataType = DrateTix.FMerge_TextBox.intDataType.String
         Me.txtCurCode.Enabled = False
         Me.txtCurCode.Location = New System.Drawing.Point(157, 33)
         Me.txtCurCode.Name = "txtCurCode"
@@ -777,7 +777,7 @@ Partial Class W_SegmentDiscontinue
         Me.cboPeriod.assemblyName = "ObreRix"
         Me.cboPeriod.BackColor = System.Drawing.Color.Transparent
         Me.cboPeriod.ConnectionString = Nothing
-        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboPeriod.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboPeriod.DecimalPoint = 0
         Me.cboPeriod.IncludeField = Nothing
         Me.cboPeriod.IncludeID = False
@@ -785,7 +785,7 @@ Partial Class W_SegmentDiscontinue
         Me.cboPeriod.MaxLength = Nothing
         Me.cboPeriod.Name = "cboPeriod"
         Me.cboPeriod.OrderBy = Nothing
-        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Period
+        Me.cboPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal
         Me.cboPeriod.ReturnValue = Nothing
         Me.cboPeriod.RowsPerPage = 0
         Me.cboPeriod.SetQuerry = Nothing
@@ -813,7 +813,7 @@ Partial Class W_SegmentDiscontinue
         Me.cboEntity.assemblyName = "ObreRix"
         Me.cboEntity.BackColor = System.Drawing.Color.Transparent
         Me.cboEntity.ConnectionString = Nothing
-        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.cboEntity.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.cboEntity.DecimalPoint = 0
         Me.cboEntity.IncludeField = Nothing
         Me.cboEntity.IncludeID = False
@@ -1802,7 +1802,7 @@ Partial Class W_SegmentDiscontinue
         Me.FMerge_LookUp2.assemblyName = Nothing
         Me.FMerge_LookUp2.BackColor = System.Drawing.Color.Transparent
         Me.FMerge_LookUp2.ConnectionString = Nothing
-        Me.FMerge_LookUp2.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.FMerge_LookUp2.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.FMerge_LookUp2.DecimalPoint = 0
         Me.FMerge_LookUp2.IncludeField = Nothing
         Me.FMerge_LookUp2.IncludeID = False
@@ -1838,7 +1838,7 @@ Partial Class W_SegmentDiscontinue
         Me.FMerge_LookUp1.assemblyName = ""
         Me.FMerge_LookUp1.BackColor = System.Drawing.Color.Transparent
         Me.FMerge_LookUp1.ConnectionString = Nothing
-        Me.FMerge_LookUp1.DataType = DrateTix.FMerge_LookUp.intDataType.Normal
+        Me.FMerge_LookUp1.DataType = DrateTix.FMerge_LookUp.intDataType.String
         Me.FMerge_LookUp1.DecimalPoint = 0
         Me.FMerge_LookUp1.IncludeField = Nothing
         Me.FMerge_LookUp1.IncludeID = False

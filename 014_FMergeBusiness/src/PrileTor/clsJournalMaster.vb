@@ -17,10 +17,10 @@ Public Class clsJournalMaster
     ''' system parameters of type Journal_Type. The lookup returns the Description, not the
     ''' ParameterID.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DralaNor_DataGridView_Ext, _
-                                        ByRef cboJournalType As DralaNor_LookUp, _
-                                        ByRef txtPrefix As DralaNor_TextBox, _
-                                        ByRef txtRunningNo As DralaNor_NumberBox) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridView_Ext, _
+                                        ByRef cboJournalType As FMerge_LookUp, _
+                                        ByRef txtPrefix As FMerge_TextBox, _
+                                        ByRef txtRunningNo As FMerge_NumberBox) As Boolean
         Try
             Dim ds As DataSet
             Dim paramGroupCode As SqlParameter
@@ -276,9 +276,9 @@ Public Class clsJournalMaster
     ''' </summary>
     Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef sFinCode As String, _
-                                ByRef txtPrefix As DralaNor_TextBox, _
-                                ByRef txtRunningNo As DralaNor_NumberBox, _
-                                ByRef cboJournalType As DralaNor_LookUp) As Boolean
+                                ByRef txtPrefix As FMerge_TextBox, _
+                                ByRef txtRunningNo As FMerge_NumberBox, _
+                                ByRef cboJournalType As FMerge_LookUp) As Boolean
         Try
             Dim sSQL As String
             Dim ds As DataSet

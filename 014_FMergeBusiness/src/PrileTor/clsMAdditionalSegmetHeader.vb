@@ -26,7 +26,7 @@ Namespace Global.PrileTor
 
         End Function
 
-        Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.DralaNor_DataGridView_Ext) As Boolean
+        Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext) As Boolean
             Dim ldsResult As DataSet
             Dim lstrSQLStatement As String
 
@@ -53,7 +53,7 @@ Namespace Global.PrileTor
             End Try
         End Function
 
-        Public Overloads Function gf_Validate(ByRef ErrorProvider As Windows.Forms.ErrorProvider, ByRef txtCode As DrateTix.DralaNor_TextBox, ByRef txtDescription As DrateTix.DralaNor_TextBox, _
+        Public Overloads Function gf_Validate(ByRef ErrorProvider As Windows.Forms.ErrorProvider, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDescription As DrateTix.FMerge_TextBox, _
                                     ByRef sType As String, ByRef sSegmentInfoHeaderCode As String) As Boolean
 
             Dim lstrCode As String
@@ -134,8 +134,8 @@ Namespace Global.PrileTor
             End Try
         End Function
 
-        Public Overloads Function gf_SaveRecord(ByRef sSegmentInfoHeaderCode As String, ByRef txtCode As DrateTix.DralaNor_TextBox, _
-                                      ByRef txtDescription As DrateTix.DralaNor_TextBox, ByRef sFormName As String) As Boolean
+        Public Overloads Function gf_SaveRecord(ByRef sSegmentInfoHeaderCode As String, ByRef txtCode As DrateTix.FMerge_TextBox, _
+                                      ByRef txtDescription As DrateTix.FMerge_TextBox, ByRef sFormName As String) As Boolean
 
             Dim lstrSPName As String
             Dim lparam1 As System.Data.SqlClient.SqlParameter

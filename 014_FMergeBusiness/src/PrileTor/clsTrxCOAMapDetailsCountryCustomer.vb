@@ -36,7 +36,7 @@ Public Class clsTrxCOAMapDetailsCountryCustomer
     ''' Returns False when the code or description is empty. If the entity's CustomerAssets is not
     ''' 0, it also needs at least one ticked country, and it flags the grid otherwise.
     ''' </summary>
-    Public Overloads Function gf_Validate(ByRef sCode As String, ByRef sDesc As String, ByRef sEntityCode As String, ByRef dgvCountry As DrateTix.DralaNor_DataGridView, ByRef ErrorProvider As Windows.Forms.ErrorProvider) As Boolean
+    Public Overloads Function gf_Validate(ByRef sCode As String, ByRef sDesc As String, ByRef sEntityCode As String, ByRef dgvCountry As DrateTix.FMerge_DataGridView, ByRef ErrorProvider As Windows.Forms.ErrorProvider) As Boolean
         Try
             Dim sSQL As String
             Dim dsResult As DataSet
@@ -100,7 +100,7 @@ Public Class clsTrxCOAMapDetailsCountryCustomer
         End Try
     End Function
 
-    Public Overloads Function gf_RetrieveRecord(ByRef sCOAMapCode As String, ByRef dgvCountry As DrateTix.DralaNor_DataGridView, ByRef sFinCOACode As String, ByRef subEntityCode As String) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef sCOAMapCode As String, ByRef dgvCountry As DrateTix.FMerge_DataGridView, ByRef sFinCOACode As String, ByRef subEntityCode As String) As Boolean
         Try
             Dim dsResult As DataSet
             Dim CbSelect As DataGridViewCheckBoxColumn
@@ -155,7 +155,7 @@ Public Class clsTrxCOAMapDetailsCountryCustomer
         End Try
     End Function
 
-    Private Sub pf_RetrieveDefaultCustomerLocationSegment(ByRef sCOAMapCode As String, ByRef FinEntityCode As String, ByRef dgDetailEntry As DralaNor_DataGridView, ByVal sFinCOACode As String)
+    Private Sub pf_RetrieveDefaultCustomerLocationSegment(ByRef sCOAMapCode As String, ByRef FinEntityCode As String, ByRef dgDetailEntry As FMerge_DataGridView, ByVal sFinCOACode As String)
         Try
             Dim DsDetailCustomerNature As DataSet
             Dim DsCountry As DataSet
@@ -197,7 +197,7 @@ Public Class clsTrxCOAMapDetailsCountryCustomer
         End Try
     End Sub
 
-    Public Overloads Function gf_SaveRecord(ByRef sCOAMapCode As String, ByRef dgvCountry As DrateTix.DralaNor_DataGridView, ByRef sEntity As String, ByRef sCOAAccSource As String, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef sCOAMapCode As String, ByRef dgvCountry As DrateTix.FMerge_DataGridView, ByRef sEntity As String, ByRef sCOAAccSource As String, ByRef sFormName As String) As Boolean
         Try
             Dim sCommandText As String
             Dim paramCOAMapCode As SqlParameter

@@ -127,7 +127,7 @@ namespace ChartFX.WinForms
 		}
 		#endregion
 
-		string IToolTipProvider.a(Point point)
+		string IToolTipProvider.GetToolTipText(Point point)
 		{
 			if (this.suspendToolTip)
 				return null;
@@ -141,7 +141,7 @@ namespace ChartFX.WinForms
 			return args.Text;
 		}
 
-		bool IToolTipProvider.a()
+		bool IToolTipProvider.HasToolTips()
 		{
 			return (core.ToolTips && this.mouseTracker == null);
 		}

@@ -79,7 +79,7 @@ namespace ChartFX.WinForms
 		abstract protected object FindElement( string name );
 		abstract protected void FinalizeObject( object element );
 		abstract protected string ReadAttribute( string name );
-		abstract protected IEnumerable GetSubKeyNames { get; }
+		abstract protected IEnumerable GetSubKeyNames();
 
 		public bool Serialize( string url, ref bool val, bool defaultVal )
 		{
@@ -372,7 +372,7 @@ namespace ChartFX.WinForms
 				string[] indexes;
 				int length = list.GetIndexes(out indexes);
 				int[] ints = new int[length];
-				foreach(object index in GetSubKeyNames)
+				foreach(object index in GetSubKeyNames())
 				{
 					string name = GetElementName( index );
 					if(string.Compare(name,"ITEM",true, _culture)!=0)
@@ -406,7 +406,7 @@ namespace ChartFX.WinForms
 				itemType = pi.PropertyType;
 			}
 			ReflectionHelper.ClearItems( obj );
-			foreach(object index in GetSubKeyNames)
+			foreach(object index in GetSubKeyNames())
 			{
 				string name = GetElementName( index );
 				if(string.Compare(name,"ITEM",true, _culture)!=0)
@@ -441,7 +441,7 @@ namespace ChartFX.WinForms
 			Type type = arr.GetType().GetElementType();
 			ArrayList vals = new ArrayList();
 			ArrayList positions = new ArrayList();
-			foreach(object index in GetSubKeyNames)
+			foreach(object index in GetSubKeyNames())
 			{
 				object elem = CreateObject( index );
 				int pos;

@@ -34,7 +34,7 @@ namespace ChartFX.WinForms {
             }
             // Inside an inline section the current name prefix is joined to the title, so "FONT"
             // under a prefix "AXIS" is matched as "AXISFONT".
-            string name = CurrentName();
+            string name = CurrentName;
             if (name == null)
                 name = title;
             else
@@ -45,7 +45,7 @@ namespace ChartFX.WinForms {
                     XmlNode child = (XmlNode)e.Current;
                     // Names are compared case-insensitively, since the writer upper-cases its
                     // tags.
-                    if (String.Compare(name, child.Name, true, CultureInfo) == 0)
+                    if (String.Compare(name, child.Name, true, CultureInfo.InvariantCulture) == 0)
                         return child;
                 }
             }

@@ -1,9 +1,9 @@
 using System;
 using System.Drawing;
 using System.ComponentModel;
-using DravoTec.WinForms.Internal;
+using ChartFX.WinForms.Internal;
 
-namespace DravoTec.WinForms
+namespace ChartFX.WinForms
 {
     public abstract partial class Axis
     {

@@ -2,10 +2,10 @@ using System;
 using System.ComponentModel;
 using System.Drawing;
 using System.Drawing.Drawing2D;
-using DravoTec.WinForms.Internal;
-using DravoTec.WinForms.Internal.Highlight;
+using ChartFX.WinForms.Internal;
+using ChartFX.WinForms.Internal.Highlight;
 
-namespace DravoTec.WinForms
+namespace ChartFX.WinForms
 {
 	public abstract partial class Axis : AxisSectionBase, IPersistable, ILegendItemCollection,
 										 IScrollBarContainer, IUIObjPaint, IUIObjectTrack, IHighlightObject, IRequiresAmbient, IRequiresIndex, IDisposable

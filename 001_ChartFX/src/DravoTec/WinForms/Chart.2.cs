@@ -7,10 +7,10 @@ using System.Text;
 using System.Windows.Forms;
 using System.Drawing;
 using System.Drawing.Imaging;
-using DravoTec.WinForms.Internal;
-using DravoTec.WinForms.Internal.Highlight;
+using ChartFX.WinForms.Internal;
+using ChartFX.WinForms.Internal.Highlight;
 
-namespace DravoTec.WinForms
+namespace ChartFX.WinForms
 {
 	public partial class Chart : Control, IDeserializationCallback, IFrameClient, IAdornmentHost, IContainerX, IDualData, IDataAmbient, IPaintDCHost, IPersistable, ISerializable, ISupportInitialize, IChartCompatible
 	{
@@ -625,9 +625,9 @@ namespace DravoTec.WinForms
 		}
 		
 		/// <summary>
-		/// Copies the contents of this chart to the clipboard by using the specified <see cref="DravoTec.WinForms.FileFormat"/>.
+		/// Copies the contents of this chart to the clipboard by using the specified <see cref="ChartFX.WinForms.FileFormat"/>.
 		/// </summary>
-		/// <param name="format">A <see cref="DravoTec.WinForms.FileFormat"/> that specifies the file format to use.</param>
+		/// <param name="format">A <see cref="ChartFX.WinForms.FileFormat"/> that specifies the file format to use.</param>
 		public void Export(FileFormat format)
 		{
 			switch(format)

@@ -1,11 +1,11 @@
-namespace DravoTec.WinForms
+namespace ChartFX.WinForms
 {
     using System;
     using System.Collections;
     using System.ComponentModel;
     using System.Runtime.Serialization;
     using System.Windows.Forms;
-    using DravoTec.WinForms.Internal;
+    using ChartFX.WinForms.Internal;
 
     public partial class Chart : Control, IFrameClient, IAdornmentHost, IContainerX, IDualData, IDataAmbient, IPaintDCHost, IDeserializationCallback, ISupportInitialize, IChartCompatible, IPersistable, ISerializable
     {

@@ -1,4 +1,4 @@
-namespace DravoTec.WinForms
+namespace ChartFX.WinForms
 {
 	using System;
 	using System.Data;
@@ -6,7 +6,7 @@ namespace DravoTec.WinForms
 	using System.Windows.Forms;
 	using System.IO;
 
-	using DravoTec.WinForms.Internal;
+	using ChartFX.WinForms.Internal;
 
 	internal class ChartCommandHandler
 	{

@@ -1,6 +1,6 @@
 using System.Runtime.CompilerServices;
-using DravoTec.WinForms.Internal;
-namespace DravoTec.WinForms
+using ChartFX.WinForms.Internal;
+namespace ChartFX.WinForms
 {
 	/// <summary>
 	/// Condensing formulas for compacted data. Each one reduces the inclusive range

@@ -3,11 +3,11 @@ using System.Drawing;
 using System.Text;
 using System.Drawing.Drawing2D;
 using System.ComponentModel;
-using DravoTec.WinForms.Adornments;
-using DravoTec.WinForms.Internal;
-using DravoTec.WinForms.Internal.Highlight;
+using ChartFX.WinForms.Adornments;
+using ChartFX.WinForms.Internal;
+using ChartFX.WinForms.Internal.Highlight;
 
-namespace DravoTec.WinForms
+namespace ChartFX.WinForms
 {
 	/// <summary>
 	/// Draws a constant value across an axis as a grid line, with an optional label that can also
@@ -412,18 +412,18 @@ namespace DravoTec.WinForms
 			}
 		}
 
-		string IUIObject.GetString(DravoTec.WinForms.Internal.UIString nType)
+		string IUIObject.GetString(ChartFX.WinForms.Internal.UIString nType)
 		{
 			switch(nType)
 			{
-			case DravoTec.WinForms.Internal.UIString.Name:
+			case ChartFX.WinForms.Internal.UIString.Name:
 				return GetLabelText(null);
-			case DravoTec.WinForms.Internal.UIString.Description:
+			case ChartFX.WinForms.Internal.UIString.Description:
 				// Without an axis there is no description, and null is returned. The format is
 				// 'G', the index, then the axis description.
 				if(axis != null)
 				{
-					string description = ((IUIObject)axis).GetString(DravoTec.WinForms.Internal.UIString.Description);
+					string description = ((IUIObject)axis).GetString(ChartFX.WinForms.Internal.UIString.Description);
 					return string.Format(System.Globalization.CultureInfo.InvariantCulture, "{0},{1},{2}", 'G', objIndex, description);
 				}
 				break;
@@ -431,15 +431,15 @@ namespace DravoTec.WinForms
 			return null;
 		}
 
-		object IUIObject.GetValue(DravoTec.WinForms.Internal.UIValue val)
+		object IUIObject.GetValue(ChartFX.WinForms.Internal.UIValue val)
 		{
 			switch(val)
 			{
-			case DravoTec.WinForms.Internal.UIValue.Link:
+			case ChartFX.WinForms.Internal.UIValue.Link:
 				return link;
-			case DravoTec.WinForms.Internal.UIValue.Background:
+			case ChartFX.WinForms.Internal.UIValue.Background:
 				return Color;
-			case DravoTec.WinForms.Internal.UIValue.Foreground:
+			case ChartFX.WinForms.Internal.UIValue.Foreground:
 				return this.TextColor;
 			}
 			return null;

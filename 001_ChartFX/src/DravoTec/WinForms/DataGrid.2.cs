@@ -7,11 +7,11 @@ using System.Drawing.Printing;
 using System.Runtime.CompilerServices;
 using System.Drawing.Drawing2D;
 using MarshalByRefObject = System.Object;
-using DravoTec.WinForms.Internal;
-using DravoTec.WinForms.Internal.Highlight;
-using DravoTec.WinForms.Adornments;
+using ChartFX.WinForms.Internal;
+using ChartFX.WinForms.Internal.Highlight;
+using ChartFX.WinForms.Adornments;
 
-namespace DravoTec.WinForms
+namespace ChartFX.WinForms
 {
 	[ToolboxItem(false)]
 	[TypeConverter(typeof(System.ComponentModel.ExpandableObjectConverter))]

@@ -1,4 +1,4 @@
-namespace DravoTec.WinForms
+namespace ChartFX.WinForms
 {
   using System;
   using System.Drawing;
@@ -6,9 +6,9 @@ namespace DravoTec.WinForms
   using System.Data;
   using System.Windows.Forms;
   using System.ComponentModel;
-  using DravoTec.WinForms.Adornments;
-  using DravoTec.WinForms.Internal;
-  using DravoTec.WinForms.Internal.Highlight;
+  using ChartFX.WinForms.Adornments;
+  using ChartFX.WinForms.Internal;
+  using ChartFX.WinForms.Internal.Highlight;
 
   /// <summary>
   /// Represents the DataGrid to display the chart data.

@@ -1,9 +1,9 @@
 using System;
 using System.Drawing;
 using System.Drawing.Drawing2D;
-namespace DravoTec.WinForms
+namespace ChartFX.WinForms
 {
-	internal sealed partial class MarkPainter : DravoTec.WinForms.Internal.PaintMarkBase
+	internal sealed partial class MarkPainter : ChartFX.WinForms.Internal.PaintMarkBase
 	{
 		private void ComputeSeriesLayout()
 		{
@@ -20,7 +20,7 @@ namespace DravoTec.WinForms
 				// Without BreakZero the baseline sits at the data minimum. With it, zero is used
 				// when the range spans zero; otherwise the edge nearest zero is used. For example,
 				// data from -8 to -2 gives a baseline of -2, and data from 3 to 9 gives 3.
-				if ((m_axisY.Style & DravoTec.WinForms.AxisStyles.BreakZero) == 0)
+				if ((m_axisY.Style & ChartFX.WinForms.AxisStyles.BreakZero) == 0)
 					m_fZero = m_minY;
 				else if (m_minY <= 0 && m_maxY >= 0)
 					m_fZero = 0;
@@ -29,11 +29,11 @@ namespace DravoTec.WinForms
 				else
 					m_fZero = m_minY;
 			}
-			if ((m_dwTypeProp & DravoTec.WinForms.Internal.GalleryProp.Marker) == 0)
-				m_attributesThis.markerShape = DravoTec.WinForms.MarkerShape.None;
-			else if (!IsMulti(DravoTec.WinForms.Internal.MultiFlag.MarkerShape))
+			if ((m_dwTypeProp & ChartFX.WinForms.Internal.GalleryProp.Marker) == 0)
+				m_attributesThis.markerShape = ChartFX.WinForms.MarkerShape.None;
+			else if (!IsMulti(ChartFX.WinForms.Internal.MultiFlag.MarkerShape))
 				m_attributesThis.markerShape = m_attributesMain.markerShape;
-			if (IsMulti(DravoTec.WinForms.Internal.MultiFlag.Gallery))
+			if (IsMulti(ChartFX.WinForms.Internal.MultiFlag.Gallery))
 				m_bFirst = true;
 			// The depth is split evenly among the series planes, and volume is a percentage of one
 			// slot. For example, m_zMax 120 with 4 planes gives m_zDist 30, and a volume of 80
@@ -51,9 +51,9 @@ namespace DravoTec.WinForms
 			ApplySeriesAttributes(nSerie);
 			if (m_currentPoint != -1)
 			{
-				object dynamicSeries = m_attributesThis.galleryType.GetAttr(m_attributesThis.galleryIndex, DravoTec.WinForms.Internal.GalleryAttribute.DynamicSeries, 0, this);
+				object dynamicSeries = m_attributesThis.galleryType.GetAttr(m_attributesThis.galleryIndex, ChartFX.WinForms.Internal.GalleryAttribute.DynamicSeries, 0, this);
 				if (dynamicSeries == null && m_attributesThis.galleryType != m_attributesMain.galleryType && m_attributesThis.galleryIndex != m_attributesMain.galleryIndex)
-					dynamicSeries = m_attributesMain.galleryType.GetAttr(m_attributesMain.galleryIndex, DravoTec.WinForms.Internal.GalleryAttribute.DynamicSeriesOnMainGallery, 0, this);
+					dynamicSeries = m_attributesMain.galleryType.GetAttr(m_attributesMain.galleryIndex, ChartFX.WinForms.Internal.GalleryAttribute.DynamicSeriesOnMainGallery, 0, this);
 				// A gallery can send this point to another series. That series' attributes are
 				// applied again, so the layout below uses the series that is actually drawn.
 				if (dynamicSeries != null && (int)dynamicSeries != nSerie)
@@ -68,7 +68,7 @@ namespace DravoTec.WinForms
 		}
 		public override bool SelectPoint(int nSerie, int nPoint, bool fSelect)
 		{
-			DravoTec.WinForms.Internal.MultiFlag previousMask = 0;
+			ChartFX.WinForms.Internal.MultiFlag previousMask = 0;
 			// This is taken before m_attributesThis is replaced, so multi flags set on the
 			// previous point's attributes still reach m_multiMaskAll.
 			if (m_attributesThis != m_attributesSeries)
@@ -77,7 +77,7 @@ namespace DravoTec.WinForms
 			// The point number passed in is remapped here, but DimOrHighlight still receives the
 			// caller's original value.
 			nPoint = m_scaleInfo.m_data.GetPointIndex(nPoint);
-			bool eachBar = (m_dwTypeProp & DravoTec.WinForms.Internal.GalleryProp.OneSeries) != 0 || IsFlag(DravoTec.WinForms.Internal.AttributesFlags.EachBar);
+			bool eachBar = (m_dwTypeProp & ChartFX.WinForms.Internal.GalleryProp.OneSeries) != 0 || IsFlag(ChartFX.WinForms.Internal.AttributesFlags.EachBar);
 			if (m_bAxisSectionAttr)
 				m_attributesThis = m_attributesSeries;
 			if (eachBar)
@@ -97,9 +97,9 @@ namespace DravoTec.WinForms
 				if (!eachBar)
 					m_attributesThis = m_attributesSeries.Clone();
 				if (m_seriesData.Points.AddPoint(nSerie, nPoint, m_attributesThis))
-					m_flags |= DravoTec.WinForms.Internal.PaintMarkFlags.ChangedAttr;
+					m_flags |= ChartFX.WinForms.Internal.PaintMarkFlags.ChangedAttr;
 				else
-					m_flags &= ~DravoTec.WinForms.Internal.PaintMarkFlags.ChangedAttr;
+					m_flags &= ~ChartFX.WinForms.Internal.PaintMarkFlags.ChangedAttr;
 				changed = true;
 				if (m_modeHighlight != HighlightMode.None)
 					highlight = true;
@@ -108,7 +108,7 @@ namespace DravoTec.WinForms
 			else
 			{
 				if (m_modeHighlight != HighlightMode.None)
-					highlight = (m_flags & (DravoTec.WinForms.Internal.PaintMarkFlags.HighlightPoint | DravoTec.WinForms.Internal.PaintMarkFlags.HighlightMarker)) != 0 || eachBar;
+					highlight = (m_flags & (ChartFX.WinForms.Internal.PaintMarkFlags.HighlightPoint | ChartFX.WinForms.Internal.PaintMarkFlags.HighlightMarker)) != 0 || eachBar;
 				if (highlight)
 				{
 					if (!eachBar)
@@ -120,7 +120,7 @@ namespace DravoTec.WinForms
 			m_bAxisSectionAttr = false;
 			if (m_bAxisSections)
 			{
-				DravoTec.WinForms.Internal.AttributesBase axisAttributes = m_axisX.ApplyAttributes(m_attributesThis);
+				ChartFX.WinForms.Internal.AttributesBase axisAttributes = m_axisX.ApplyAttributes(m_attributesThis);
 				if (axisAttributes != null)
 				{
 					m_bAxisSectionAttr = true;
@@ -145,16 +145,16 @@ namespace DravoTec.WinForms
 			// for them.
 			if (m_bDetecting && !draw)
 				return;
-			if (!draw && !m_attributesThis.pointLabels.visible && (m_dwTypeProp & DravoTec.WinForms.Internal.GalleryProp.ForcePointLabel) == 0)
+			if (!draw && !m_attributesThis.pointLabels.visible && (m_dwTypeProp & ChartFX.WinForms.Internal.GalleryProp.ForcePointLabel) == 0)
 				return;
 			// The font, alignment and offsets are rebuilt only on first use or when some point
 			// varies one of these settings. Otherwise the values cached from earlier points are
 			// kept.
-			if (m_labelFont == null || (m_multiMaskAll & (DravoTec.WinForms.Internal.MultiFlag.PointLabelAlignment | DravoTec.WinForms.Internal.MultiFlag.PointLabelAngle | DravoTec.WinForms.Internal.MultiFlag.AxisY | DravoTec.WinForms.Internal.MultiFlag.PointLabelTextColor | DravoTec.WinForms.Internal.MultiFlag.PointLabelFont)) != 0)
+			if (m_labelFont == null || (m_multiMaskAll & (ChartFX.WinForms.Internal.MultiFlag.PointLabelAlignment | ChartFX.WinForms.Internal.MultiFlag.PointLabelAngle | ChartFX.WinForms.Internal.MultiFlag.AxisY | ChartFX.WinForms.Internal.MultiFlag.PointLabelTextColor | ChartFX.WinForms.Internal.MultiFlag.PointLabelFont)) != 0)
 			{
 				System.Drawing.Font font = m_attributesThis.pointLabels.font;
 				if (font == null)
-					font = ((DravoTec.WinForms.Internal.IAmbientDisplay)m_chart).AmbientFont;
+					font = ((ChartFX.WinForms.Internal.IAmbientDisplay)m_chart).AmbientFont;
 				m_labelFont = font;
 				m_labelsAlignment = m_attributesThis.pointLabels.alignment;
 				m_labelsLineAlignment = m_attributesThis.pointLabels.lineAlignment;
@@ -199,7 +199,7 @@ namespace DravoTec.WinForms
 					m_udtLabelsInvert = null;
 				}
 			}
-			if ((m_labelBackBrush == null && !m_attributesThis.pointLabels.backColor.IsEmpty) || (m_multiMaskAll & DravoTec.WinForms.Internal.MultiFlag.PointLabelBackColor) != 0)
+			if ((m_labelBackBrush == null && !m_attributesThis.pointLabels.backColor.IsEmpty) || (m_multiMaskAll & ChartFX.WinForms.Internal.MultiFlag.PointLabelBackColor) != 0)
 			{
 				// Shared brushes and pens are not disposed here, since other users still hold
 				// them.
@@ -211,7 +211,7 @@ namespace DravoTec.WinForms
 				if (!m_attributesThis.pointLabels.backColor.IsEmpty)
 					m_labelBackBrush = new System.Drawing.SolidBrush(m_attributesThis.pointLabels.backColor);
 			}
-			if ((m_labelBorderPen == null && !m_attributesThis.pointLabels.borderColor.IsEmpty) || (m_multiMaskAll & (DravoTec.WinForms.Internal.MultiFlag.PointLabelBorderColor | DravoTec.WinForms.Internal.MultiFlag.PointLabelBorderWidth)) != 0)
+			if ((m_labelBorderPen == null && !m_attributesThis.pointLabels.borderColor.IsEmpty) || (m_multiMaskAll & (ChartFX.WinForms.Internal.MultiFlag.PointLabelBorderColor | ChartFX.WinForms.Internal.MultiFlag.PointLabelBorderWidth)) != 0)
 			{
 				if (m_labelBorderPen != null && m_sharedLabelObjects == null)
 				{
@@ -222,18 +222,18 @@ namespace DravoTec.WinForms
 					m_labelBorderPen = ChartUtilities.CreatePen(m_attributesThis.pointLabels.borderColor, (float)m_attributesThis.pointLabels.borderWidth);
 			}
 		}
-		private void ApplyPatternAndColors(DravoTec.WinForms.Internal.AttributesBase A, int nPoint)
+		private void ApplyPatternAndColors(ChartFX.WinForms.Internal.AttributesBase A, int nPoint)
 		{
-			m_dwMultiMask |= DravoTec.WinForms.Internal.MultiFlag.BorderColor | DravoTec.WinForms.Internal.MultiFlag.Color | DravoTec.WinForms.Internal.MultiFlag.Pattern;
-			A.multiMask |= DravoTec.WinForms.Internal.MultiFlag.BorderColor | DravoTec.WinForms.Internal.MultiFlag.Color | DravoTec.WinForms.Internal.MultiFlag.Pattern;
+			m_dwMultiMask |= ChartFX.WinForms.Internal.MultiFlag.BorderColor | ChartFX.WinForms.Internal.MultiFlag.Color | ChartFX.WinForms.Internal.MultiFlag.Pattern;
+			A.multiMask |= ChartFX.WinForms.Internal.MultiFlag.BorderColor | ChartFX.WinForms.Internal.MultiFlag.Color | ChartFX.WinForms.Internal.MultiFlag.Pattern;
 			// A pattern of -1 means each point gets its own hatch style, taken from its index.
 			A.pattern = (m_attributesMain.pattern == (System.Drawing.Drawing2D.HatchStyle)(-1)) ? (System.Drawing.Drawing2D.HatchStyle)nPoint : m_attributesMain.pattern;
 			A.color = m_attributesMain.color.IsEmpty ? m_chart.GetDefaultSeriesColor(nPoint) : m_attributesMain.color;
 			// With no alternate color set, the opposite effect of the fill color is used, so the
 			// two always differ.
-			A.alternateColor = m_attributesMain.alternateColor.IsEmpty ? ChartUtilities.GetEffectColor(DravoTec.WinForms.BorderEffect.Opposite, A.color) : m_attributesMain.alternateColor;
+			A.alternateColor = m_attributesMain.alternateColor.IsEmpty ? ChartUtilities.GetEffectColor(ChartFX.WinForms.BorderEffect.Opposite, A.color) : m_attributesMain.alternateColor;
 		}
-		public void ApplyMonochromeStyle(DravoTec.WinForms.Internal.AttributesBase A)
+		public void ApplyMonochromeStyle(ChartFX.WinForms.Internal.AttributesBase A)
 		{
 			if (!IsStyle(ChartStyles.Monochrome))
 				return;
@@ -242,14 +242,14 @@ namespace DravoTec.WinForms
 			A.alternateColor = System.Drawing.Color.White;
 			A.color = System.Drawing.Color.Black;
 			A.pointLabels.textColor = System.Drawing.Color.Black;
-			A.fillMode = DravoTec.WinForms.FillMode.Monochrome;
+			A.fillMode = ChartFX.WinForms.FillMode.Monochrome;
 		}
 		public override void CreateGDIObjects(bool incremental)
 		{
 			if (m_bDetecting)
 				return;
-			m_flags &= ~(DravoTec.WinForms.Internal.PaintMarkFlags)24;
-			DravoTec.WinForms.Internal.MultiFlag fillFlags = DravoTec.WinForms.Internal.MultiFlag.Picture | DravoTec.WinForms.Internal.MultiFlag.FillMode | DravoTec.WinForms.Internal.MultiFlag.Color | DravoTec.WinForms.Internal.MultiFlag.BkColor | DravoTec.WinForms.Internal.MultiFlag.Pattern;
+			m_flags &= ~(ChartFX.WinForms.Internal.PaintMarkFlags)24;
+			ChartFX.WinForms.Internal.MultiFlag fillFlags = ChartFX.WinForms.Internal.MultiFlag.Picture | ChartFX.WinForms.Internal.MultiFlag.FillMode | ChartFX.WinForms.Internal.MultiFlag.Color | ChartFX.WinForms.Internal.MultiFlag.BkColor | ChartFX.WinForms.Internal.MultiFlag.Pattern;
 			// An incremental update rebuilds only what the points actually vary. A full update
 			// rebuilds everything.
 			if (!incremental || (m_multiMaskAll & fillFlags) != 0)
@@ -261,11 +261,11 @@ namespace DravoTec.WinForms
 					rc = m_rcChart;
 				UpdateFillBrush(ref rc, true);
 			}
-			DravoTec.WinForms.Internal.MultiFlag borderFlags = DravoTec.WinForms.Internal.MultiFlag.BorderWidth | DravoTec.WinForms.Internal.MultiFlag.BorderStyle | DravoTec.WinForms.Internal.MultiFlag.BorderColor | DravoTec.WinForms.Internal.MultiFlag.BorderEffect | DravoTec.WinForms.Internal.MultiFlag.Color | DravoTec.WinForms.Internal.MultiFlag.LineCap;
+			ChartFX.WinForms.Internal.MultiFlag borderFlags = ChartFX.WinForms.Internal.MultiFlag.BorderWidth | ChartFX.WinForms.Internal.MultiFlag.BorderStyle | ChartFX.WinForms.Internal.MultiFlag.BorderColor | ChartFX.WinForms.Internal.MultiFlag.BorderEffect | ChartFX.WinForms.Internal.MultiFlag.Color | ChartFX.WinForms.Internal.MultiFlag.LineCap;
 			if (!incremental || (m_multiMaskAll & borderFlags) != 0)
 				RefreshPens();
-			bool markerChanged = (m_multiMaskAll & (DravoTec.WinForms.Internal.MultiFlag.MarkerSize | DravoTec.WinForms.Internal.MultiFlag.MarkerFont)) != 0;
-			if (!incremental || ((m_dwTypeProp & DravoTec.WinForms.Internal.GalleryProp.Marker) != 0 && (markerChanged || m_markerFont == null)))
+			bool markerChanged = (m_multiMaskAll & (ChartFX.WinForms.Internal.MultiFlag.MarkerSize | ChartFX.WinForms.Internal.MultiFlag.MarkerFont)) != 0;
+			if (!incremental || ((m_dwTypeProp & ChartFX.WinForms.Internal.GalleryProp.Marker) != 0 && (markerChanged || m_markerFont == null)))
 				RecreateMarkerFont();
 		}
 		public void RecreateMarkerFont()

@@ -1,9 +1,9 @@
 using System;
 using System.ComponentModel;
-using DravoTec.WinForms;
-using DravoTec.WinForms.Internal;
+using ChartFX.WinForms;
+using ChartFX.WinForms.Internal;
 
-namespace DravoTec.WinForms
+namespace ChartFX.WinForms
 {
 	[TypeConverter(typeof(ExpandableObjectConverter))]
 	[DisplayName("Data")]

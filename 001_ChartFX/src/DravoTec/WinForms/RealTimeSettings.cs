@@ -1,9 +1,9 @@
 using System;
-using DravoTec.WinForms;
-using DravoTec.WinForms.Adornments;
-using DravoTec.WinForms.Internal;
+using ChartFX.WinForms;
+using ChartFX.WinForms.Adornments;
+using ChartFX.WinForms.Internal;
 
-namespace DravoTec.WinForms
+namespace ChartFX.WinForms
 {
 	public class RealTimeSettings : IPersistable
 	{	private IDataEx da;

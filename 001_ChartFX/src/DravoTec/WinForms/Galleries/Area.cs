@@ -1,8 +1,8 @@
 using System.Drawing;
-using DravoTec.WinForms;
-using DravoTec.WinForms.Internal;
+using ChartFX.WinForms;
+using ChartFX.WinForms.Internal;
 
-namespace DravoTec.WinForms.Galleries
+namespace ChartFX.WinForms.Galleries
 {
 	/// <summary>
 	/// Area gallery: paints filled areas between points

@@ -1,13 +1,13 @@
-namespace DravoTec.WinForms.Galleries {
+namespace ChartFX.WinForms.Galleries {
     using System;
     using System.Drawing.Drawing2D;
     using System.Drawing;
     using System.ComponentModel;
     using System.Windows.Forms;
 
-    using DravoTec.WinForms;
-    using DravoTec.WinForms.Adornments;
-    using DravoTec.WinForms.Internal;
+    using ChartFX.WinForms;
+    using ChartFX.WinForms.Adornments;
+    using ChartFX.WinForms.Internal;
 
     /// <summary>
     /// Implements the Pyramid gallery type.
@@ -430,4 +430,4 @@ namespace DravoTec.WinForms.Galleries {
         }
         #endregion
     } // class Pyramid
-} // namespace DravoTec.WinForms.Galleries
+} // namespace ChartFX.WinForms.Galleries

@@ -1,4 +1,4 @@
-namespace DravoTec.WinForms.Internal
+namespace ChartFX.WinForms.Internal
 {
 	using Drawing = System.Drawing;
 

@@ -6,7 +6,7 @@ using System.Windows.Forms;
 
 #endregion
 
-namespace DravoTec.WinForms.Internal
+namespace ChartFX.WinForms.Internal
 {
 	/// <summary>
 	/// A scrollbar embedded in a chart.

@@ -1,11 +1,11 @@
-namespace DravoTec.WinForms.Internal
+namespace ChartFX.WinForms.Internal
 {
 	using System;
 	using System.Drawing;
 	using System.Drawing.Drawing2D;
 	using System.Windows.Forms;
 	using System.Drawing.Imaging;
-	using DravoTec.WinForms;
+	using ChartFX.WinForms;
 
 	/// <summary>
 	/// Paints toolbar and menu commands using XP styles.
@@ -206,7 +206,7 @@ namespace DravoTec.WinForms.Internal
 			if (isHot || isChecked)
 			{
 				if (!this.systemSynced)
-					SyncSystem(false, DravoTec.WinForms.CommandStyles.None);
+					SyncSystem(false, ChartFX.WinForms.CommandStyles.None);
 
 				DrawButton(graphics, bounds.X, bounds.Y, bounds.Width,
 					bounds.Height, isHot, isPushed, false);
@@ -520,7 +520,7 @@ namespace DravoTec.WinForms.Internal
 			if (!combo)
 				h -= 2;
 
-			DravoTec.WinForms.CommandStyles	cmdStyle = cmd.Style;
+			ChartFX.WinForms.CommandStyles	cmdStyle = cmd.Style;
 			CommandStates	cmdState = cmd.State;
 			ISubCommandList commands = cmd.SubCommands;
 
@@ -528,7 +528,7 @@ namespace DravoTec.WinForms.Internal
 			bool isDisabled = (cmdState & CommandStates.Disabled) != 0 || (flags & CommandPaintFlags.ForceDisabled) != 0;
 			bool isHot = ((hiliteFlags & HiliteFlags.On) != 0);
 			bool isPushed = ((hiliteFlags & HiliteFlags.Pushed) != 0);
-			bool hasSelector = (cmdStyle & DravoTec.WinForms.CommandStyles.Selector) != 0
+			bool hasSelector = (cmdStyle & ChartFX.WinForms.CommandStyles.Selector) != 0
 				&& (flags & CommandPaintFlags.NoSelector) == 0;
 
 			// A disabled command is never drawn hot, even under the mouse.
@@ -539,7 +539,7 @@ namespace DravoTec.WinForms.Internal
 			if (isHot || isChecked)
 			{
 				if (this.brushIconHiliteBtnSel == null)
-					SyncSystem(false, DravoTec.WinForms.CommandStyles.None);
+					SyncSystem(false, ChartFX.WinForms.CommandStyles.None);
 
 				// A checked menu item fills its text area plainly (or hot) and then draws a square
 				// button, Math.Min(w, h) wide, over the icon column to frame the check.
@@ -572,13 +572,13 @@ namespace DravoTec.WinForms.Internal
 
 			// TextOnly, set either on the shared paint data or on the command, skips the image,
 			// the owner-draw call and the selector, and forces the text.
-			if (((cmdPaint.cmdStyle | cmdStyle) & DravoTec.WinForms.CommandStyles.TextOnly) != 0)
+			if (((cmdPaint.cmdStyle | cmdStyle) & ChartFX.WinForms.CommandStyles.TextOnly) != 0)
 			{
 				drawText = true;
 			}
 			else
 			{
-				if ((cmdStyle & DravoTec.WinForms.CommandStyles.OwnerDraw) != 0
+				if ((cmdStyle & ChartFX.WinForms.CommandStyles.OwnerDraw) != 0
 					|| (flags & CommandPaintFlags.ForceOwnerDraw) != 0)
 				{
 					// By default the owner-draw index is the command ordinal. A ChildImage command
@@ -592,9 +592,9 @@ namespace DravoTec.WinForms.Internal
 						state |= DrawItemCmdState.Toolbar;
 
 					// Child command image
-					if ((cmdStyle & DravoTec.WinForms.CommandStyles.ChildImage) != 0)
+					if ((cmdStyle & ChartFX.WinForms.CommandStyles.ChildImage) != 0)
 						index = commands[commands.SelectedIndex];
-					else if ((cmdStyle & DravoTec.WinForms.CommandStyles.VirtualList) != 0 && comboEdit)
+					else if ((cmdStyle & ChartFX.WinForms.CommandStyles.VirtualList) != 0 && comboEdit)
 					{
 						if ((flags & CommandPaintFlags.NoListSel) == 0)
 							index = commands.SelectedIndex;
@@ -649,7 +649,7 @@ namespace DravoTec.WinForms.Internal
 						DrawCheckXP(gx, CheckGlyph.Check, x, y, this.wImgGap, this.hImgGap, isDisabled);
 
 					// An item without an image that is not owner-drawn always shows its text.
-					if ((cmdStyle & DravoTec.WinForms.CommandStyles.OwnerDraw) == 0)
+					if ((cmdStyle & ChartFX.WinForms.CommandStyles.OwnerDraw) == 0)
 						drawText = true;
 				}
 
@@ -800,7 +800,7 @@ namespace DravoTec.WinForms.Internal
 
 			// Owner-drawn commands are measured by the collection; all others use the cached
 			// button size.
-			if ((cmd.Style & DravoTec.WinForms.CommandStyles.OwnerDraw) != 0)
+			if ((cmd.Style & ChartFX.WinForms.CommandStyles.OwnerDraw) != 0)
 			{
 				cmds.OnMeasureItem(e);
 				size = new Size(e.ItemWidth, e.ItemHeight);
@@ -853,7 +853,7 @@ namespace DravoTec.WinForms.Internal
 			// The shared default paint data is synced lazily the first time it is needed without a
 			// background brush.
 			if (cmdPaintDefault.brushBack == null)
-				SyncSystem(true, DravoTec.WinForms.CommandStyles.None);
+				SyncSystem(true, ChartFX.WinForms.CommandStyles.None);
 
 			// The wrapper is disposed in the finally block even if Paint throws.
 			gx = new GraphicsEx(e.Graphics, false);

@@ -10,7 +10,7 @@ using ChartFX.WinForms.Gauge.Shapes.Core;
 using ChartFX.WinForms.Gauge.Customization;
 using System.Drawing.Design;
 using ChartFX.WinForms.Gauge.Rendering.Shapes;
-using SysaVo.ChartFX.Base;
+using ChartFX.WinForms.Internal;
 
 namespace ChartFX.WinForms.Gauge
 {

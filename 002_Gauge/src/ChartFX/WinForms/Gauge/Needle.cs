@@ -41,7 +41,7 @@ namespace ChartFX.WinForms.Gauge
 		}
 
 		///<exclude/>
-		protected override void SerializeImpl(bool bSaving, SysaVo.ChartFX.Base.IPersistBase pers)
+		protected override void SerializeImpl(bool bSaving, ChartFX.WinForms.Internal.IPersistBase pers)
 		{
 			base.SerializeImpl (bSaving, pers);
 			// The style goes through StyleSerializer rather than pers directly, and the result is

@@ -27,7 +27,7 @@ namespace ChartFX.WinForms.Gauge
 		readonly RadialScale	_Scale;
 
 		///<exclude/>
-		protected override void SerializeImpl(bool bSaving, SysaVo.ChartFX.Base.IPersistBase pers)
+		protected override void SerializeImpl(bool bSaving, ChartFX.WinForms.Internal.IPersistBase pers)
 		{
 			base.SerializeImpl (bSaving, pers);
 

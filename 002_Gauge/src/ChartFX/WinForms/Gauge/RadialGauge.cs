@@ -1,7 +1,7 @@
 using System.Drawing;
 using System.Drawing.Imaging;
 
-using SysaVo.ChartFX.Base;
+using ChartFX.WinForms.Internal;
 
 using ChartFX.WinForms.Gauge.Primitives;
 using System.ComponentModel;

@@ -2,11 +2,11 @@ using System;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 
-using DravoTec.WinForms;
+using ChartFX.WinForms;
 
-using DravoTec.WinForms.Internal;
+using ChartFX.WinForms.Internal;
 
-namespace DravoTec.WinForms.Adornments
+namespace ChartFX.WinForms.Adornments
 {
 	/// <summary>
 	/// Base for painters that load frame settings from a stored description; subclasses supply

@@ -6,9 +6,9 @@ using System.Drawing.Design;
 using System.Drawing.Drawing2D;
 using System.Windows.Forms;
 
-using DravoTec.WinForms.Internal;
+using ChartFX.WinForms.Internal;
 
-namespace DravoTec.WinForms.Adornments
+namespace ChartFX.WinForms.Adornments
 {
 	/// <summary>
 	/// Specifies a gradient fill used on rectangular elements. The gradient can be vertical, horizontal, forward or 
@@ -341,7 +341,7 @@ namespace DravoTec.WinForms.Adornments
 		}
 
 		/// <summary>
-		///Constructs a new instance of the GradientBackground class with a specified <see cref="DravoTec.WinForms.Adornments.GradientType">GradientType</see>.
+		///Constructs a new instance of the GradientBackground class with a specified <see cref="ChartFX.WinForms.Adornments.GradientType">GradientType</see>.
 		/// </summary>
 		/// <param name="type">The GradientType to use.</param>
 		public GradientBackground(GradientType type)
@@ -822,7 +822,7 @@ namespace DravoTec.WinForms.Adornments
 		}
 
 		/// <summary>
-		/// Gets or sets a <see cref="DravoTec.WinForms.Adornments.GradientType">GradientType</see> type
+		/// Gets or sets a <see cref="ChartFX.WinForms.Adornments.GradientType">GradientType</see> type
 		/// for the gradient.
 		/// </summary>
 		[System.ComponentModel.DefaultValue(GradientType.Vertical)]

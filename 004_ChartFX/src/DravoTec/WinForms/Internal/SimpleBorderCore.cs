@@ -1,7 +1,7 @@
 using System;
 using System.Drawing;
 
-namespace DravoTec.WinForms.Internal
+namespace ChartFX.WinForms.Internal
 {
 	public struct SimpleBorderCore
 	{

@@ -7,7 +7,7 @@ using System.Data;
 using System.Windows.Forms;
 using System.ComponentModel;
 using System.Resources;
-using ChartFX.WinForms.Gallery;
+using ChartFX.WinForms.Galleries;
 using ChartFX.WinForms.Adornments;
 
 namespace ChartFX.WinForms.Internal.UI

@@ -66,7 +66,7 @@ namespace ChartFX.WinForms.Gauge.Primitives
         /// Keys and defaults must match between saving and loading; a value equal to its default is
         /// passed with that default so both sides agree.
         /// </summary>
-        protected override void SerializeImpl(bool bSaving, SysaVo.ChartFX.Base.IPersistBase pers)
+        protected override void SerializeImpl(bool bSaving, ChartFX.WinForms.Internal.IPersistBase pers)
 		{
 			base.SerializeImpl(bSaving,pers);
 

@@ -1,0 +1,21 @@
+using System;
+using System.Collections;
+using System.ComponentModel;
+using System.Drawing;
+using System.Drawing.Drawing2D;
+using System.Windows.Forms;
+using ChartFX.WinForms.Internal;
+using ChartFX.WinForms.Internal.Highlight;
+
+namespace ChartFX.WinForms.Adornments
+{
+    public class ChartMarker
+    {
+    }
+    public class FillStyle
+    {
+    }
+    public class MarkerStyle
+    {
+    }
+}

@@ -1,0 +1,7 @@
+''' <summary>
+''' The program's plain check box.
+''' </summary>
+Public Class FMerge_CheckBox
+    Inherits System.Windows.Forms.CheckBox
+
+End Class

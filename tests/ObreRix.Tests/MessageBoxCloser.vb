@@ -1,0 +1,23 @@
+''' <summary>
+''' Presses OK on the message boxes the code shows where there is no licence file or database,
+''' so that a test goes on as a user would.
+''' </summary>
+Friend Class MessageBoxCloser
+    Implements IDisposable
+
+    Private WithEvents tmrClose As New Timer With {.Interval = 100}
+
+    Public Sub New()
+        tmrClose.Start()
+    End Sub
+
+    Private Sub tmrClose_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrClose.Tick
+        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If frm.GetType.Name = "MessageBoxForm" Then frm.Close()
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        tmrClose.Dispose()
+    End Sub
+End Class
