@@ -5,7 +5,6 @@ Imports FMergeBusiness.clsConnection
 Imports FMergeBusiness.clsExtended
 Imports FMergeBusiness.clsError
 Imports DrateTix
-Imports DrateTix.FMerge_DataGridViewEntry
 
 ''' <summary>
 ''' This is the business layer of the key-financial journal form. The five empty overrides below
@@ -184,45 +183,45 @@ Public Class clsTrxKeyFinancial_JEntry
                 .Columns.Clear()
 
                 'Add Column
-                .Columns.Insert(0, New LookupColumn())
+                .Columns.Insert(0, New FMerge_DataGridViewEntry.LookupColumn())
                 .Columns(0).HeaderText = "Account Code"
                 ' The Tag is the look-up key passed to AddLookupData. Columns 0 and 1 share one
                 ' key, and so do columns 5 and 6.
                 .Columns(0).Tag = "Fin_COA_Code"
                 .Columns(0).Width = Len(.Columns(0).HeaderText)
 
-                .Columns.Insert(1, New LookupColumn())
+                .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn())
                 .Columns(1).HeaderText = "Description"
                 .Columns(1).Tag = "Fin_COA_Code"
                 ' "Description" has 11 characters, so the width is 605 pixels.
                 .Columns(1).Width = Len(.Columns(1).HeaderText) * 55
 
-                .Columns.Insert(2, New FMerge_NumberBox)
+                .Columns.Insert(2, New FMerge_DataGridViewEntry.FMerge_NumberBox)
                 .Columns(2).HeaderText = "Debit "
                 ' The header "Debit " has 6 characters including the trailing space, so the width
                 ' is 156 pixels.
                 .Columns(2).Width = Len(.Columns(2).HeaderText) * 26
 
-                .Columns.Insert(3, New FMerge_NumberBox)
+                .Columns.Insert(3, New FMerge_DataGridViewEntry.FMerge_NumberBox)
                 .Columns(3).HeaderText = "Credit"
                 ' The width is taken from column 2's header, so both amount columns are 156 pixels
                 ' wide.
                 .Columns(3).Width = Len(.Columns(2).HeaderText) * 26
 
-                .Columns.Insert(4, New LookupColumn())
+                .Columns.Insert(4, New FMerge_DataGridViewEntry.LookupColumn())
                 .Columns(4).HeaderText = "Business Segment"
                 .Columns(4).Tag = "Fin_IndustriesCode"
                 ' "Business Segment" has 16 characters, so the width is 160 pixels.
                 .Columns(4).Width = Len(.Columns(4).HeaderText) * 10
 
-                .Columns.Insert(5, New LookupColumn())
+                .Columns.Insert(5, New FMerge_DataGridViewEntry.LookupColumn())
                 .Columns(5).HeaderText = "Customer Location"
                 .Columns(5).Tag = "Fin_CountryCode"
                 ' "Customer Location" has 17 characters, so the width is 119 pixels. Column 6
                 ' reuses this header length and gets the same width.
                 .Columns(5).Width = Len(.Columns(5).HeaderText) * 7
 
-                .Columns.Insert(6, New LookupColumn())
+                .Columns.Insert(6, New FMerge_DataGridViewEntry.LookupColumn())
                 .Columns(6).HeaderText = "Assets Location"
                 .Columns(6).Tag = "Fin_CountryCode"
                 .Columns(6).Width = Len(.Columns(5).HeaderText) * 7

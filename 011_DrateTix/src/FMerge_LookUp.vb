@@ -55,6 +55,11 @@ Public Class FMerge_LookUp
         AddHandler frmLookUpDGV.btnAdd.Click, AddressOf btnAdd_Click
     End Sub
 
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then frmLookUpDGV.Dispose()
+        MyBase.Dispose(disposing)
+    End Sub
+
 #Region "Properties"
     <Category("FMerge_Custom")> Public Property AddFormName() As String
     <Category("FMerge_Custom")> Public Property AddFormDescription() As String
@@ -217,7 +222,9 @@ Public Class FMerge_LookUp
         If dtGiven IsNot Nothing Then
             dtData = dtGiven
         ElseIf Trim(strSetQuerry) = "" Then
-            dtData = New DataTable
+            ' Nothing to show yet: no rows are bound until a query or rows are given.
+            dtLookUp = New DataTable
+            Return dtLookUp
         Else
             dtData = New DataTable
             Using cnLookUp As New SqlConnection(strConnectionString)
@@ -305,8 +312,9 @@ Public Class FMerge_LookUp
             Text = ""
         Else
             Dim strColumn As String = gf_ReturnColumn()
-            Text = If(IsDBNull(drRow(strColumn)), "", CStr(drRow(strColumn)))
+            ' The row is chosen before the text changes, so TextChanged handlers read it.
             lstSelection.Add(drRow)
+            Text = If(IsDBNull(drRow(strColumn)), "", CStr(drRow(strColumn)))
         End If
     End Sub
 #End Region

@@ -1,4 +1,3 @@
-Imports DrateTix
 Imports DrateTix.FMerge_DataGridViewEntry
 Imports System.Data.SqlClient
 

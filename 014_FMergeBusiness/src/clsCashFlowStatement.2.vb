@@ -141,7 +141,7 @@ Partial Public Class clsCashFlowStatement
                 .Columns(1).HeaderText = "Transaction Description"
                 .Columns(1).Tag = "Fin_TransactionHeaderCode"
                 .Columns(1).Width = Len(.Columns(1).HeaderText) * 22
-                .Columns.Insert(2, New FMerge_NumberBox)
+                .Columns.Insert(2, New FMerge_DataGridViewEntry.FMerge_NumberBox)
                 .Columns(2).HeaderText = "Cash Inflow/(Outflow)"
                 .Columns(2).Width = Len(.Columns(2).HeaderText) * 8
 
@@ -160,7 +160,7 @@ Partial Public Class clsCashFlowStatement
                 ' Fin_COA_Code.
                 .Columns(1).Tag = "Fin_COA_Code"
                 .Columns(1).Width = Len(dgvTransferInOut.Columns(1).HeaderText) * 40
-                .Columns.Insert(2, New FMerge_NumberBox)
+                .Columns.Insert(2, New FMerge_DataGridViewEntry.FMerge_NumberBox)
                 .Columns(2).HeaderText = "(Debit)/Credit"
                 .Columns(2).Width = Len(dgvTransferInOut.Columns(2).HeaderText) * 13
             End With
@@ -188,7 +188,7 @@ Partial Public Class clsCashFlowStatement
                 .Columns(1).Tag = "Fin_COA_Code"
                 .Columns(1).Width = Len(dgvNonCashIncome.Columns(1).HeaderText) * 45
 
-                .Columns.Insert(2, New FMerge_NumberBox)
+                .Columns.Insert(2, New FMerge_DataGridViewEntry.FMerge_NumberBox)
                 .Columns(2).HeaderText = "(Income)/Expenditure"
                 .Columns(2).Width = Len(dgvNonCashIncome.Columns(2).HeaderText) * 9
 
@@ -217,7 +217,7 @@ Partial Public Class clsCashFlowStatement
                 .Columns(1).HeaderText = "NCI/Acquisition/Disposal Item Description"
                 .Columns(1).Tag = "Fin_CashFlow_Extra_Code"
                 .Columns(1).Width = Len(dgvMIAcqDisp.Columns(1).HeaderText) * 13
-                .Columns.Insert(2, New FMerge_NumberBox)
+                .Columns.Insert(2, New FMerge_DataGridViewEntry.FMerge_NumberBox)
                 .Columns(2).HeaderText = "Amount"
                 .Columns(2).Width = Len(dgvMIAcqDisp.Columns(2).HeaderText) * 25
                 .Columns.Insert(3, btnD)

@@ -2,7 +2,6 @@ Imports DrateTix
 Imports globalModule
 Imports FMergeControl
 Imports FMergeSecurity
-Imports DrateTix.FMerge_DataGridViewEntry
 Imports Microsoft.Office.Interop
 Imports System.ComponentModel
 Imports DrateTix.FMerge_LookUp

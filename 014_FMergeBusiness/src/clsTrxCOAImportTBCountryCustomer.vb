@@ -136,18 +136,18 @@ Public Class clsTrxCOAImportTBCountryCustomer
             dgvDetails.Refresh()
 
             With dgvDetails
-                Dim colCurrentCredit As New FMerge_NumberBox
-                Dim colCurrentDebit As New FMerge_NumberBox
+                Dim colCurrentCredit As New FMerge_DataGridViewEntry.FMerge_NumberBox
+                Dim colCurrentDebit As New FMerge_DataGridViewEntry.FMerge_NumberBox
 
-                Dim colRate As New FMerge_NumberBox
-                Dim colForexDebit_P As New FMerge_NumberBox
-                Dim colForexCredit_P As New FMerge_NumberBox
+                Dim colRate As New FMerge_DataGridViewEntry.FMerge_NumberBox
+                Dim colForexDebit_P As New FMerge_DataGridViewEntry.FMerge_NumberBox
+                Dim colForexCredit_P As New FMerge_DataGridViewEntry.FMerge_NumberBox
 
-                Dim colPrevApprovedCredit As New FMerge_NumberBox
-                Dim colPrevApprovedDebit As New FMerge_NumberBox
+                Dim colPrevApprovedCredit As New FMerge_DataGridViewEntry.FMerge_NumberBox
+                Dim colPrevApprovedDebit As New FMerge_DataGridViewEntry.FMerge_NumberBox
 
-                Dim colVForexDebit_P As New FMerge_NumberBox
-                Dim colVForexCredit_P As New FMerge_NumberBox
+                Dim colVForexDebit_P As New FMerge_DataGridViewEntry.FMerge_NumberBox
+                Dim colVForexCredit_P As New FMerge_DataGridViewEntry.FMerge_NumberBox
 
 
                 'Set Header Text

@@ -9,7 +9,6 @@ Imports DrateTix.FMerge_DateTime 'to declare control define in fmerge control
 Imports DrateTix.FMerge_LookUp 'to declare control define in fmerge control
 Imports DrateTix.FMerge_TextBox 'to declare control define in fmerge control
 Imports DrateTix.FMerge_DataGridView 'to declare control define in fmerge control
-Imports DrateTix.FMerge_DataGridViewEntry 'to declare control define in fmerge control
 Imports DrateTix.FMerge_NumberBox 'to declare control define in fmerge control
 Imports MelbeTor
 Imports ICSharpCode.SharpZipLib.Zip

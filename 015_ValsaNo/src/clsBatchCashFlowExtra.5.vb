@@ -8,7 +8,6 @@ Imports FMergeBusiness.clsConnection
 Imports FMergeBusiness.clsTrxCashFlowExtraEntry
 Imports FMergeBusiness.clsTrxCashFlowExtraImport
 Imports DrateTix
-Imports DrateTix.FMerge_DataGridViewEntry
 Imports DrateTix.FMerge_LookUp
 Imports DrateTix.FMerge_TextBox
 Imports DrateTix.FMerge_NumberBox

@@ -4,7 +4,6 @@ Imports DrateTix.FMerge_LookUp
 Imports DrateTix.FMerge_TextBox
 Imports DrateTix.FMerge_FCI_ClassControl
 Imports DrateTix.FMerge_Numeric
-Imports DrateTix.FMerge_DataGridViewEntry
 Imports System.Data.SqlClient
 Imports DrateTix
 ''' <summary>

@@ -1,6 +1,5 @@
 Option Explicit On
 Imports FMergeBusiness
-Imports DrateTix
 Imports DrateTix.FMerge_DataGridViewEntry
 Public Class clsYTDConSumFixBatch
     Inherits clsData

@@ -14,9 +14,6 @@ Namespace Microsoft.Reporting.WinForms
         Private mName As String
         Private mValue As Object
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal name As String, ByVal dataSourceValue As Object)
             mName = name
             mValue = dataSourceValue
@@ -51,9 +48,6 @@ Namespace Microsoft.Reporting.WinForms
     Public Class ReportParameter
         Private mName As String
         Private mValues As New StringCollection
-
-        Public Sub New()
-        End Sub
 
         Public Sub New(ByVal name As String, ByVal value As String)
             mName = name
@@ -117,30 +111,19 @@ Namespace Microsoft.Reporting.WinForms
     ''' A remark of a rendering. Rendering as plain text gives none.
     ''' </summary>
     Public Class Warning
-        Public ReadOnly Property Message() As String
-            Get
-                Return ""
-            End Get
-        End Property
     End Class
 
     Public MustInherit Class Report
         Private mParameters As New List(Of ReportParameter)
 
-        Public Property DisplayName() As String
-
-        Public Overridable Sub SetParameters(ByVal parameters As IEnumerable(Of ReportParameter))
+        Public Sub SetParameters(ByVal parameters As IEnumerable(Of ReportParameter))
             For Each p As ReportParameter In parameters
                 mParameters.RemoveAll(Function(x) String.Equals(x.Name, p.Name, StringComparison.OrdinalIgnoreCase))
                 mParameters.Add(p)
             Next
         End Sub
 
-        Public Sub SetParameters(ByVal parameter As ReportParameter)
-            SetParameters(New ReportParameter() {parameter})
-        End Sub
-
-        Public Overridable Function GetParameters() As ReportParameterInfoCollection
+        Public Function GetParameters() As ReportParameterInfoCollection
             Dim list As New List(Of ReportParameterInfo)
             For Each p As ReportParameter In mParameters
                 Dim values As New List(Of String)
@@ -152,9 +135,6 @@ Namespace Microsoft.Reporting.WinForms
             Return New ReportParameterInfoCollection(list)
         End Function
 
-        Friend Sub ClearParameters()
-            mParameters.Clear()
-        End Sub
     End Class
 
     ''' <summary>
@@ -166,9 +146,7 @@ Namespace Microsoft.Reporting.WinForms
         Private mDataSources As New ReportDataSourceCollection
 
         Public Property ReportEmbeddedResource() As String
-        Public Property ReportPath() As String
         Public Property EnableHyperlinks() As Boolean
-        Public Property EnableExternalImages() As Boolean
 
         Public ReadOnly Property DataSources() As ReportDataSourceCollection
             Get
@@ -187,10 +165,6 @@ Namespace Microsoft.Reporting.WinForms
             streams = New String() {}
             warnings = New Warning() {}
             Return New UTF8Encoding(False).GetBytes(ToText())
-        End Function
-
-        Public Function Render(ByVal format As String) As Byte()
-            Return Render(format, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
         End Function
 
         Friend Function ToText() As String

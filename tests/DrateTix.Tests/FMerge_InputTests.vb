@@ -1,5 +1,8 @@
 Imports System.ComponentModel
 
+' The focus test shows a form; the other window tests must not run beside it.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class FMerge_InputTests
 
     Private Class NumberBox

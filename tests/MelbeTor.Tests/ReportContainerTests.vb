@@ -19,7 +19,9 @@ Public Class ReportContainerTests
     End Function
 
     Private Shared Function MenuItem(ByVal frm As Form, ByVal name As String) As ToolStripItem
-        Return frm.Controls.OfType(Of MenuStrip).Single().Items.Find(name, True).Single()
+        Dim menus As IEnumerable(Of ToolStripItem) = frm.Controls.OfType(Of MenuStrip).Single().Items.Cast(Of ToolStripItem)()
+        Dim items As IEnumerable(Of ToolStripItem) = menus.Concat(menus.OfType(Of ToolStripMenuItem).SelectMany(Function(m) m.DropDownItems.Cast(Of ToolStripItem)()))
+        Return items.Single(Function(i) i.Name = name)
     End Function
 
     <Fact>

@@ -24,17 +24,17 @@ namespace ChartFX.WinForms
     [System.Flags]
     public enum AllowChanges
     {
-        AllowDrag = 0,
-        Clipboard = 1,
-        Default = 2,
-        Fonts = 3,
-        Gallery = 4,
-        Print = 5,
-        ResizePanes = 6,
-        Rotate = 7,
-        SeriesGallery = 8,
-        Titles = 9,
-        View3D = 10,
+        AllowDrag = 0x1,
+        Clipboard = 0x2,
+        Default = 0x4,
+        Fonts = 0x8,
+        Gallery = 0x10,
+        Print = 0x20,
+        ResizePanes = 0x40,
+        Rotate = 0x80,
+        SeriesGallery = 0x100,
+        Titles = 0x200,
+        View3D = 0x400,
     }
     public class Attributes3D
     {
@@ -68,16 +68,16 @@ namespace ChartFX.WinForms
     public enum AxisPaint
     {
         None = 0,
-        After = 1,
-        Axis = 2,
-        Before = 3,
-        CustomGrid = 4,
-        Detected = 5,
-        FullPaint = 6,
-        Grid = 7,
-        Labels = 8,
-        NoBorder = 9,
-        Title = 10,
+        After = 0x1,
+        Axis = 0x2,
+        Before = 0x4,
+        CustomGrid = 0x8,
+        Detected = 0x10,
+        FullPaint = 0x20,
+        Grid = 0x40,
+        Labels = 0x80,
+        NoBorder = 0x100,
+        Title = 0x200,
     }
     public class AxisPaintInfo
     {
@@ -169,20 +169,20 @@ namespace ChartFX.WinForms
     [System.Flags]
     public enum ChartResources
     {
-        AggressiveAllocation = 0,
-        Cleared = 1,
-        Default = 2,
-        Dirty = 3,
-        HasRealData = 4,
-        HasValues = 5,
-        InitializeHidden = 6,
-        InterpolateHidden = 7,
-        PointsChanged = 8,
-        PreservedSettings = 9,
-        RandomPending = 10,
-        Resized = 11,
-        SeriesChanged = 12,
-        ValuesChanged = 13,
+        AggressiveAllocation = 0x1,
+        Cleared = 0x2,
+        Default = 0x4,
+        Dirty = 0x8,
+        HasRealData = 0x10,
+        HasValues = 0x20,
+        InitializeHidden = 0x40,
+        InterpolateHidden = 0x80,
+        PointsChanged = 0x100,
+        PreservedSettings = 0x200,
+        RandomPending = 0x400,
+        Resized = 0x800,
+        SeriesChanged = 0x1000,
+        ValuesChanged = 0x2000,
     }
     public enum CheckGlyph
     {
@@ -275,11 +275,11 @@ namespace ChartFX.WinForms
     [System.Flags]
     public enum CommandStates
     {
-        Checked = 0,
-        Default = 1,
-        Disabled = 2,
-        Hidden = 3,
-        Selector = 4,
+        Checked = 0x1,
+        Default = 0x2,
+        Disabled = 0x4,
+        Hidden = 0x8,
+        Selector = 0x10,
     }
     public class CommandUIEventArgs
     {
@@ -347,18 +347,18 @@ namespace ChartFX.WinForms
     [System.Flags]
     public enum Face
     {
-        All = 0,
-        Back = 1,
-        Bottom = 2,
-        Front = 3,
-        Left = 4,
-        LeftBorder = 5,
-        NoDefaultBrush = 6,
-        NoShadows = 7,
-        NoSideBorders = 8,
-        Right = 9,
-        RightBorder = 10,
-        Top = 11,
+        All = 0x1,
+        Back = 0x2,
+        Bottom = 0x4,
+        Front = 0x8,
+        Left = 0x10,
+        LeftBorder = 0x20,
+        NoDefaultBrush = 0x40,
+        NoShadows = 0x80,
+        NoSideBorders = 0x100,
+        Right = 0x200,
+        RightBorder = 0x400,
+        Top = 0x800,
     }
     public enum FieldUsage
     {
@@ -375,28 +375,28 @@ namespace ChartFX.WinForms
     [System.Flags]
     public enum FileContents
     {
-        AxisSections = 0,
-        ColorsAndStyles = 1,
-        CustomElements = 2,
-        CustomGridlinesText = 3,
-        Data = 4,
-        DataBind = 5,
-        Default = 6,
-        DockableBars = 7,
-        Extensions = 8,
-        Fonts = 9,
-        General = 10,
-        License = 11,
-        PerPointAttributes = 12,
-        PrinterInfo = 13,
-        ReuseExtensions = 14,
-        Scale = 15,
-        ScrollZoomInfo = 16,
-        SeriesAttributes = 17,
-        Template = 18,
-        Text = 19,
-        Titles = 20,
-        TitlesText = 21,
+        AxisSections = 0x1,
+        ColorsAndStyles = 0x2,
+        CustomElements = 0x4,
+        CustomGridlinesText = 0x8,
+        Data = 0x10,
+        DataBind = 0x20,
+        Default = 0x40,
+        DockableBars = 0x80,
+        Extensions = 0x100,
+        Fonts = 0x200,
+        General = 0x400,
+        License = 0x800,
+        PerPointAttributes = 0x1000,
+        PrinterInfo = 0x2000,
+        ReuseExtensions = 0x4000,
+        Scale = 0x8000,
+        ScrollZoomInfo = 0x10000,
+        SeriesAttributes = 0x20000,
+        Template = 0x40000,
+        Text = 0x80000,
+        Titles = 0x100000,
+        TitlesText = 0x200000,
     }
     public enum FileFormat
     {
@@ -443,11 +443,11 @@ namespace ChartFX.WinForms
     public enum HighlightModes
     {
         None = 0,
-        Dimmed = 1,
-        GlobalChange = 2,
-        Immediate = 3,
-        On = 4,
-        Transition = 5,
+        Dimmed = 0x1,
+        GlobalChange = 0x2,
+        Immediate = 0x4,
+        On = 0x8,
+        Transition = 0x10,
     }
     public enum HighlightSpeed
     {
@@ -626,13 +626,13 @@ namespace ChartFX.WinForms
     [System.Flags]
     public enum RadarOptions
     {
-        Circular = 0,
-        Clockwise = 1,
-        Closed = 2,
-        FillArea = 3,
-        None2 = 4,
-        Shadows = 5,
-        ShowLines = 6,
+        Circular = 0x1,
+        Clockwise = 0x2,
+        Closed = 0x4,
+        FillArea = 0x8,
+        None2 = 0x10,
+        Shadows = 0x20,
+        ShowLines = 0x40,
     }
     public enum RealTimeAction
     {
@@ -740,133 +740,134 @@ namespace ChartFX.WinForms
     public enum AxisStyles
     {
         None = 0,
-        AllowHalf = 1,
-        AutoCenter = 2,
-        AutoFirstLabel = 3,
-        AutoLabelLayout = 4,
-        AutoMinorStep = 5,
-        AutoScale = 6,
-        BreakZero = 7,
-        Centered = 8,
-        Default = 9,
-        DetectArea = 10,
-        FixRightAligned = 11,
-        ForceZero = 12,
-        GridFront = 13,
-        Hide = 14,
-        HideText = 15,
-        HighlightValues = 16,
-        IgnoreLabels = 17,
-        Inverted = 18,
-        LeftAligned = 19,
-        LongTick = 20,
-        NotClipped = 21,
-        Notify = 22,
-        RotateText = 23,
-        RoundStep = 24,
-        Show2Levels = 25,
-        ShowEnds = 26,
-        ShowIntermediateLogLabels = 27,
-        SingleLine = 28,
-        Staggered = 29,
-        TextIsLabelFormat = 30,
+        AllowHalf = 0x1,
+        AutoCenter = 0x2,
+        AutoFirstLabel = 0x4,
+        AutoLabelLayout = 0x8,
+        AutoMinorStep = 0x10,
+        AutoScale = 0x20,
+        BreakZero = 0x40,
+        Centered = 0x80,
+        Default = 0x100,
+        DetectArea = 0x200,
+        FixRightAligned = 0x400,
+        ForceZero = 0x800,
+        GridFront = 0x1000,
+        Hide = 0x2000,
+        HideText = 0x4000,
+        HighlightValues = 0x8000,
+        IgnoreLabels = 0x10000,
+        Inverted = 0x20000,
+        LeftAligned = 0x40000,
+        LongTick = 0x80000,
+        NotClipped = 0x100000,
+        Notify = 0x200000,
+        RotateText = 0x400000,
+        RoundStep = 0x800000,
+        Show2Levels = 0x1000000,
+        ShowEnds = 0x2000000,
+        ShowIntermediateLogLabels = 0x4000000,
+        SingleLine = 0x8000000,
+        Staggered = 0x10000000,
+        TextIsLabelFormat = 0x20000000,
     }
     [System.Flags]
     public enum ChartStyles
     {
-        Actual3D = 0,
-        AllowScroll = 1,
-        Arrows3D = 2,
-        CacheImage = 3,
-        Default = 4,
-        DoubleBuffer = 5,
-        GetTipDrag = 6,
-        HideZLabels = 7,
-        Monochrome = 8,
-        NoTextSmoothing = 9,
-        OnlyChart = 10,
-        PaintMarker = 11,
-        PaintNoChart = 12,
-        ScrollBars = 13,
-        ToolTips = 14,
+        Actual3D = 0x1,
+        AllowScroll = 0x2,
+        Arrows3D = 0x4,
+        CacheImage = 0x8,
+        Default = 0x10,
+        DoubleBuffer = 0x20,
+        GetTipDrag = 0x40,
+        HideZLabels = 0x80,
+        Monochrome = 0x100,
+        NoTextSmoothing = 0x200,
+        OnlyChart = 0x400,
+        PaintMarker = 0x800,
+        PaintNoChart = 0x1000,
+        ScrollBars = 0x2000,
+        ToolTips = 0x4000,
     }
     [System.Flags]
     public enum CommandStyles
     {
         None = 0,
-        ChildImage = 1,
-        Group = 2,
-        GroupHead = 3,
-        OwnerDraw = 4,
-        PreferImage = 5,
-        Selector = 6,
-        ShowTextOnly = 7,
-        SmartList = 8,
-        Transposed = 9,
-        TwoState = 10,
-        VirtualList = 11,
+        ChildImage = 0x1,
+        Group = 0x2,
+        GroupHead = 0x4,
+        OwnerDraw = 0x8,
+        PreferImage = 0x10,
+        Selector = 0x20,
+        ShowTextOnly = 0x40,
+        SmartList = 0x80,
+        Transposed = 0x100,
+        TwoState = 0x200,
+        VirtualList = 0x400,
     }
     [System.Flags]
     public enum CustomGridLineStyles
     {
         None = 0,
-        BackOnly = 1,
-        ColorText = 2,
-        Hide = 3,
-        HideLine = 4,
-        HideText = 5,
-        OutsideText = 6,
-        ShowValue = 7,
+        BackOnly = 0x1,
+        ColorText = 0x2,
+        Hide = 0x4,
+        HideLine = 0x8,
+        HideText = 0x10,
+        OutsideText = 0x20,
+        ShowValue = 0x40,
     }
     [System.Flags]
     public enum DataSourceStyles
     {
-        DatesAsLabels = 0,
-        KeepLabels = 1,
-        KeepScale = 2,
-        KeepSeriesLegend = 3,
-        ReadXValues = 4,
-        ReadYFromValues = 5,
-        RewindBeforeReading = 6,
-        Transpose = 7,
+        DatesAsLabels = 0x1,
+        KeepLabels = 0x2,
+        KeepScale = 0x4,
+        KeepSeriesLegend = 0x8,
+        ReadXValues = 0x10,
+        ReadYFromValues = 0x20,
+        RewindBeforeReading = 0x40,
+        Transpose = 0x80,
     }
     [System.Flags]
     public enum DrawTextStyles
     {
         None = 0,
-        LimitLineSpacing = 1,
-        NoClipping = 2,
-        RichText = 3,
-        RightAlignBug = 4,
-        Rtf = 5,
-        SingleLine = 6,
-        WordBreak = 7,
+        LimitLineSpacing = 0x1,
+        NoClipping = 0x2,
+        RichText = 0x4,
+        RightAlignBug = 0x8,
+        Rtf = 0x10,
+        SingleLine = 0x20,
+        WordBreak = 0x40,
     }
     [System.Flags]
     public enum LegendBoxStyles
     {
         None = 0,
-        HidePartial = 1,
-        NoColor = 2,
-        RightAlign = 3,
-        ShowMenu = 4,
-        Wordbreak = 5,
+        HidePartial = 0x1,
+        NoColor = 0x2,
+        RightAlign = 0x4,
+        ShowMenu = 0x8,
+        Wordbreak = 0x10,
     }
     [System.Flags]
     public enum RandomDataStyles
     {
         None = 0,
-        Disabled = 1,
-        FromValues = 2,
-        Labels = 3,
-        NegativeValues = 4,
-        XValues = 5,
+        Disabled = 0x1,
+        FromValues = 0x2,
+        Labels = 0x4,
+        NegativeValues = 0x8,
+        XValues = 0x10,
     }
     public interface IBorderAdornment
     {
     }
     public interface IDataArray
     {
+        double this[int series, int point] { get; set; }
     }
     public interface IScaleCalculator
     {

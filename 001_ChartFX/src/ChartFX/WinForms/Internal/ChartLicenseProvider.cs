@@ -97,7 +97,7 @@ namespace ChartFX.WinForms.Internal
 			}
 			return text;
 		}
-		string ILicenseKeySource.a(Type A_0, string A_1, ref LicenseFlags A_2)
+		string ILicenseKeySource.GetLicense(Type A_0, string A_1, ref LicenseFlags A_2)
 		{
 			string text = "License.txt";
 			text = LicenseHelper.GetLocalizedString(A_0, text);

@@ -544,6 +544,11 @@ namespace ChartFX.WinForms.Internal
             trialCheckActive = value;
         }
 
+        internal string GetLicenseKey()
+        {
+            return licenseKey;
+        }
+
         internal void ClearLicenseKey()
         {
             licenseKey = null;

@@ -84,14 +84,14 @@ namespace ChartFX.WinForms.Internal
     [System.Flags]
     public enum BorderCoreType
     {
-        DarkOuter = 0,
-        Flat = 1,
-        Inner = 2,
-        LightOuter = 3,
-        Outer = 4,
-        RaisedInner = 5,
-        RaisedOuter = 6,
-        SunkenOuter = 7,
+        DarkOuter = 0x1,
+        Flat = 0x2,
+        Inner = 0x4,
+        LightOuter = 0x8,
+        Outer = 0x10,
+        RaisedInner = 0x20,
+        RaisedOuter = 0x40,
+        SunkenOuter = 0x80,
     }
     public class CommandsEventArgs
     {
@@ -99,11 +99,11 @@ namespace ChartFX.WinForms.Internal
     [System.Flags]
     public enum DrawItemCmdState
     {
-        ComboBoxEdit = 0,
-        Default = 1,
-        Disabled = 2,
-        Selected = 3,
-        Toolbar = 4,
+        ComboBoxEdit = 0x1,
+        Default = 0x2,
+        Disabled = 0x4,
+        Selected = 0x8,
+        Toolbar = 0x10,
     }
     public class DrawText
     {
@@ -145,11 +145,11 @@ namespace ChartFX.WinForms.Internal
     public enum Flag3D
     {
         None = 0,
-        CubeExactBorder = 1,
-        Horizontal = 2,
-        InternalBorder = 3,
-        NoShadow = 4,
-        PieHole = 5,
+        CubeExactBorder = 0x1,
+        Horizontal = 0x2,
+        InternalBorder = 0x4,
+        NoShadow = 0x8,
+        PieHole = 0x10,
     }
     public interface IUIObjPaint : IUIObject
     {
@@ -183,35 +183,35 @@ namespace ChartFX.WinForms.Internal
     [System.Flags]
     public enum PaintBar
     {
-        Background = 0,
-        BackgroundFilled = 1,
-        Backscreen = 2,
-        Bar = 3,
-        Border = 4,
-        Client = 5,
-        ClientImage = 6,
-        Complete = 7,
-        Contents = 8,
-        Default = 9,
-        Export = 10,
-        fixedArea = 11,
-        Foreground = 12,
-        Frame = 13,
-        FullControl = 14,
-        ImageOnly = 15,
-        Layout = 16,
-        Legend = 17,
-        NoBackImage = 18,
-        PaintFrame = 19,
-        PaintWholeRect = 20,
-        PlotArea = 21,
-        positionLocked = 22,
-        Print = 23,
-        PrintBkImage = 24,
-        SkipBars = 25,
-        Text = 26,
-        Transparent = 27,
-        UseOldDisplayRectangle = 28,
+        Background = 0x1,
+        BackgroundFilled = 0x2,
+        Backscreen = 0x4,
+        Bar = 0x8,
+        Border = 0x10,
+        Client = 0x20,
+        ClientImage = 0x40,
+        Complete = 0x80,
+        Contents = 0x100,
+        Default = 0x200,
+        Export = 0x400,
+        fixedArea = 0x800,
+        Foreground = 0x1000,
+        Frame = 0x2000,
+        FullControl = 0x4000,
+        ImageOnly = 0x8000,
+        Layout = 0x10000,
+        Legend = 0x20000,
+        NoBackImage = 0x40000,
+        PaintFrame = 0x80000,
+        PaintWholeRect = 0x100000,
+        PlotArea = 0x200000,
+        positionLocked = 0x400000,
+        Print = 0x800000,
+        PrintBkImage = 0x1000000,
+        SkipBars = 0x2000000,
+        Text = 0x4000000,
+        Transparent = 0x8000000,
+        UseOldDisplayRectangle = 0x10000000,
     }
     public class PaintInfo
     {
@@ -277,259 +277,300 @@ namespace ChartFX.WinForms.Internal
     public enum AdornmentFlags
     {
         None = 0,
-        BarSupported = 1,
-        BaseDoubleBuffer = 2,
-        DontDrawChildItems = 3,
-        Draw = 4,
-        FullBorder = 5,
-        Handled = 6,
-        HotspotsSupported = 7,
-        InternalLine = 8,
-        Isolated = 9,
-        LegendSupported = 10,
-        Printable = 11,
-        TicksSupported = 12,
+        BarSupported = 0x1,
+        BaseDoubleBuffer = 0x2,
+        DontDrawChildItems = 0x4,
+        Draw = 0x8,
+        FullBorder = 0x10,
+        Handled = 0x20,
+        HotspotsSupported = 0x40,
+        InternalLine = 0x80,
+        Isolated = 0x100,
+        LegendSupported = 0x200,
+        Printable = 0x400,
+        TicksSupported = 0x800,
     }
     [System.Flags]
     public enum AttributesFlags
     {
         None = 0,
-        Cluster = 1,
-        EachBar = 2,
-        HideSeries = 3,
-        Horizontal = 4,
-        InternalBorder = 5,
-        NoBorders = 6,
-        Show3D = 7,
-        UseBorderForLines = 8,
+        Cluster = 0x1,
+        EachBar = 0x2,
+        HideSeries = 0x4,
+        Horizontal = 0x8,
+        InternalBorder = 0x10,
+        NoBorders = 0x20,
+        Show3D = 0x40,
+        UseBorderForLines = 0x80,
     }
     [System.Flags]
     public enum AxisFlags
     {
-        NonLinear = 0,
-        PointAttr = 1,
+        NonLinear = 0x1,
+        PointAttr = 0x2,
     }
     [System.Flags]
     public enum BarFlags
     {
-        AdornmentGrabber = 0,
-        Compact = 1,
-        CompactPaint = 2,
-        Fresh = 3,
-        InteractiveOnly = 4,
-        InternalLine = 5,
-        New = 6,
-        PaintBackground = 7,
-        PlotAreaOnly = 8,
-        SupportTitles = 9,
+        AdornmentGrabber = 0x1,
+        Compact = 0x2,
+        CompactPaint = 0x4,
+        Fresh = 0x8,
+        InteractiveOnly = 0x10,
+        InternalLine = 0x20,
+        New = 0x40,
+        PaintBackground = 0x80,
+        PlotAreaOnly = 0x100,
+        SupportTitles = 0x200,
     }
     [System.Flags]
     public enum BarStateFlags
     {
-        AutoSizeNeeded = 0,
-        DockChanged = 1,
-        MarginsChanged = 2,
-        ParentVisible = 3,
-        TitlesChanged = 4,
-        UserCapture = 5,
+        AutoSizeNeeded = 0x1,
+        DockChanged = 0x2,
+        MarginsChanged = 0x4,
+        ParentVisible = 0x8,
+        TitlesChanged = 0x10,
+        UserCapture = 0x20,
     }
     [System.Flags]
     public enum BorderCoreFlag
     {
-        Adjust = 0,
-        Bottom = 1,
-        Left = 2,
-        Middle = 3,
-        Rect = 4,
-        Right = 5,
-        Swap = 6,
-        Top = 7,
+        Adjust = 0x1,
+        Bottom = 0x2,
+        Left = 0x4,
+        Middle = 0x8,
+        Rect = 0x10,
+        Right = 0x20,
+        Swap = 0x40,
+        Top = 0x80,
     }
     [System.Flags]
     public enum ChartFlags
     {
-        b = 0,
-        HasFont = 1,
-        HasFullTrust = 2,
-        i = 3,
-        k = 4,
-        l = 5,
-        m = 6,
-        NoInvalidate = 7,
-        NoRepaint = 8,
-        NoSeriesGalleryValidation = 9,
-        OnLoading = 10,
-        Persisted = 11,
-        PersonalizeInitialized = 12,
-        q = 13,
-        Serializing = 14,
-        SeriesNotPersisted = 15,
-        StateChanged = 16,
+        b = 0x1,
+        HasFont = 0x2,
+        HasFullTrust = 0x4,
+        i = 0x8,
+        k = 0x10,
+        l = 0x20,
+        m = 0x40,
+        NoInvalidate = 0x80,
+        NoRepaint = 0x100,
+        NoSeriesGalleryValidation = 0x200,
+        OnLoading = 0x400,
+        Persisted = 0x800,
+        PersonalizeInitialized = 0x1000,
+        q = 0x2000,
+        Serializing = 0x4000,
+        SeriesNotPersisted = 0x8000,
+        StateChanged = 0x10000,
     }
     [System.Flags]
     public enum CommandMenuFlags
     {
         None = 0,
-        ExternalHandler = 1,
-        TopMenu = 2,
+        ExternalHandler = 0x1,
+        TopMenu = 0x2,
     }
     [System.Flags]
     public enum CommandPaintFlags
     {
-        Combo = 0,
-        ComboEdit = 1,
-        ForceDisabled = 2,
-        ForceOwnerDraw = 3,
-        Horz = 4,
-        IndentText = 5,
-        List = 6,
-        MenuBar = 7,
-        MenuFixes = 8,
-        NoCheck = 9,
-        NoImage = 10,
-        NoListSel = 11,
-        NoSelector = 12,
-        Text = 13,
-        Toolbar = 14,
+        Combo = 0x1,
+        ComboEdit = 0x2,
+        ForceDisabled = 0x4,
+        ForceOwnerDraw = 0x8,
+        Horz = 0x10,
+        IndentText = 0x20,
+        List = 0x40,
+        MenuBar = 0x80,
+        MenuFixes = 0x100,
+        NoCheck = 0x200,
+        NoImage = 0x400,
+        NoListSel = 0x800,
+        NoSelector = 0x1000,
+        Text = 0x2000,
+        Toolbar = 0x4000,
     }
     [System.Flags]
     public enum DataProviderFlags
     {
         None = 0,
-        ChangedEvent = 1,
-        ColumnNames = 2,
-        DataItems = 3,
-        DelayReadToBind = 4,
-        ReportUsage = 5,
-        RequiredDataSize = 6,
+        ChangedEvent = 0x1,
+        ColumnNames = 0x2,
+        DataItems = 0x4,
+        DelayReadToBind = 0x8,
+        ReportUsage = 0x10,
+        RequiredDataSize = 0x20,
     }
     [System.Flags]
     public enum FrameFlags
     {
-        AdornmentFullBorder = 0,
-        FullBorder = 1,
-        HasSize = 2,
-        LayoutPending = 3,
+        AdornmentFullBorder = 0x1,
+        FullBorder = 0x2,
+        HasSize = 0x4,
+        LayoutPending = 0x8,
     }
     [System.Flags]
     public enum GetInfoStringFlag
     {
         None = 0,
-        Title = 1,
+        Title = 0x1,
     }
     [System.Flags]
     public enum HiliteFlags
     {
         None = 0,
-        Off = 1,
-        On = 2,
-        Pushed = 3,
+        Off = 0x1,
+        On = 0x2,
+        Pushed = 0x4,
     }
     [System.Flags]
     public enum LayoutFlag
     {
-        Border = 0,
-        BuiltinBorder = 1,
-        ClientImage = 2,
-        FullLayout = 3,
-        IgnoreBars = 4,
-        Interactive = 5,
-        NoVisible = 6,
-        Print = 7,
-        PrintLike = 8,
+        Border = 0x1,
+        BuiltinBorder = 0x2,
+        ClientImage = 0x4,
+        FullLayout = 0x8,
+        IgnoreBars = 0x10,
+        Interactive = 0x20,
+        NoVisible = 0x40,
+        Print = 0x80,
+        PrintLike = 0x100,
     }
     [System.Flags]
     public enum LegendFlags
     {
-        a = 0,
-        b = 1,
+        a = 0x1,
+        b = 0x2,
     }
     [System.Flags]
-    public enum LicenseFlags
+    public enum LicenseFlags : long
     {
         None = 0,
-        aa = 1,
-        ae = 2,
-        al = 3,
-        am = 4,
-        an = 5,
-        CallerCheck = 6,
-        CallerLicense = 7,
-        CallerMismatch = 8,
-        DataMismatch = 9,
-        DesignMode = 10,
-        Evaluation = 11,
-        HasComment = 12,
-        HasCompany = 13,
-        HasEdition = 14,
-        HasEmail = 15,
-        HasExpiredMessage = 16,
-        HasExtra = 17,
-        HasGraceDays = 18,
-        HasLicensee = 19,
-        HasLicenseType = 20,
-        HasMaxUsers = 21,
-        HasMessage = 22,
-        HasProductInfo = 23,
-        HasScope = 24,
-        HasSerialNumber = 25,
-        HasStatusOverride = 26,
-        HasTrialDays = 27,
-        HasVersion = 28,
-        InvalidEncoding = 29,
-        MachineLocked = 30,
-        s = 31,
-        Sha1Missing = 32,
-        SignatureMissing = 33,
-        t = 34,
-        TimeLimited = 35,
-        u = 36,
-        Upgrade = 37,
-        Valid = 38,
-        VerificationFailure = 39,
-        Verified = 40,
-        y = 41,
-        z = 42,
+        aa = 0x1,
+        ae = 0x2,
+        al = 0x4,
+        am = 0x8,
+        an = 0x10,
+        CallerCheck = 0x20,
+        CallerLicense = 0x40,
+        CallerMismatch = 0x80,
+        DataMismatch = 0x100,
+        DesignMode = 0x200,
+        Evaluation = 0x400,
+        HasComment = 0x800,
+        HasCompany = 0x1000,
+        HasEdition = 0x2000,
+        HasEmail = 0x4000,
+        HasExpiredMessage = 0x8000,
+        HasExtra = 0x10000,
+        HasGraceDays = 0x20000,
+        HasLicensee = 0x40000,
+        HasLicenseType = 0x80000,
+        HasMaxUsers = 0x100000,
+        HasMessage = 0x200000,
+        HasProductInfo = 0x400000,
+        HasScope = 0x800000,
+        HasSerialNumber = 0x1000000,
+        HasStatusOverride = 0x2000000,
+        HasTrialDays = 0x4000000,
+        HasVersion = 0x8000000,
+        InvalidEncoding = 0x10000000,
+        MachineLocked = 0x20000000,
+        s = 0x40000000,
+        Sha1Missing = 0x80000000L,
+        SignatureMissing = 0x100000000L,
+        t = 0x200000000L,
+        TimeLimited = 0x400000000L,
+        u = 0x800000000L,
+        Upgrade = 0x1000000000L,
+        Valid = 0x2000000000L,
+        VerificationFailure = 0x4000000000L,
+        Verified = 0x8000000000L,
+        y = 0x10000000000L,
+        z = 0x20000000000L,
     }
     [System.Flags]
-    public enum MultiFlag
+    public enum MultiFlag : long
     {
         None = 0,
-        AxisX = 1,
-        AxisY = 2,
-        BkColor = 3,
-        Border = 4,
-        BorderColor = 5,
-        BorderEffect = 6,
-        BorderStyle = 7,
-        BorderWidth = 8,
-        Color = 9,
-        CylSides = 10,
-        FillMode = 11,
-        Gallery = 12,
-        InternalBorder = 13,
-        LineCap = 14,
-        Link = 15,
-        MarkerFont = 16,
-        MarkerShape = 17,
-        MarkerSize = 18,
-        MarkerStep = 19,
-        Pattern = 20,
-        Picture = 21,
-        PointLabelAlignment = 22,
-        PointLabelAngle = 23,
-        PointLabelBackColor = 24,
-        PointLabelBorderColor = 25,
-        PointLabelBorderWidth = 26,
-        PointLabelFont = 27,
-        PointLabels = 28,
-        PointLabelTextColor = 29,
-        SeparateSlice = 30,
-        Stacked = 31,
-        Tag = 32,
-        Text = 33,
-        Visible = 34,
-        Volume = 35,
+        AxisX = 0x1,
+        AxisY = 0x2,
+        BkColor = 0x4,
+        Border = 0x8,
+        BorderColor = 0x10,
+        BorderEffect = 0x20,
+        BorderStyle = 0x40,
+        BorderWidth = 0x80,
+        Color = 0x100,
+        CylSides = 0x200,
+        FillMode = 0x400,
+        Gallery = 0x800,
+        InternalBorder = 0x1000,
+        LineCap = 0x2000,
+        Link = 0x4000,
+        MarkerFont = 0x8000,
+        MarkerShape = 0x10000,
+        MarkerSize = 0x20000,
+        MarkerStep = 0x40000,
+        Pattern = 0x80000,
+        Picture = 0x100000,
+        PointLabelAlignment = 0x200000,
+        PointLabelAngle = 0x400000,
+        PointLabelBackColor = 0x800000,
+        PointLabelBorderColor = 0x1000000,
+        PointLabelBorderWidth = 0x2000000,
+        PointLabelFont = 0x4000000,
+        PointLabels = 0x8000000,
+        PointLabelTextColor = 0x10000000,
+        SeparateSlice = 0x20000000,
+        Stacked = 0x40000000,
+        Tag = 0x80000000L,
+        Text = 0x100000000L,
+        Visible = 0x200000000L,
+        Volume = 0x400000000L,
+    }
+    [System.Flags]
+    public enum GalleryProp : long
+    {
+        None = 0,
+        AcumScale = 0x1,
+        AcumSeries = 0x2,
+        AlwaysHorz = 0x4,
+        Axis = 0x8,
+        Centered = 0x10,
+        ClipStraight = 0x20,
+        Connected = 0x40,
+        ConnectedZAxis = 0x80,
+        CustomLegend = 0x100,
+        Cylinder = 0x200,
+        ForcesZoom = 0x400,
+        Horz = 0x800,
+        InfoString = 0x1000,
+        LabelsAllowed = 0x2000,
+        Legend = 0x4000,
+        Marker = 0x8000,
+        MultiDefault = 0x10000,
+        MustCluster = 0x20000,
+        NeedPen = 0x40000,
+        No3D = 0x80000,
+        No3DView = 0x100000,
+        NoClip = 0x200000,
+        NoCluster = 0x400000,
+        NoCrossTab = 0x800000,
+        NoDetect = 0x1000000,
+        NoMulti = 0x2000000,
+        NoTransparency = 0x4000000,
+        OneSeries = 0x8000000,
+        Percentage = 0x10000000,
+        PointHighlighting = 0x20000000,
+        SideBySide = 0x40000000,
+        Stacked = 0x80000000L,
+        StackedAPI = 0x100000000L,
+        StackedDefault = 0x200000000L,
+        UseIniValues = 0x400000000L,
+        XY = 0x800000000L,
     }
     [System.Flags]
     public enum Outside
@@ -541,98 +582,101 @@ namespace ChartFX.WinForms.Internal
         Down = 0x8,
     }
     [System.Flags]
-    public enum ObjFlags
+    public enum ObjFlags : long
     {
         None = 0,
-        Array = 1,
-        ArrayElement = 2,
-        Binary = 3,
-        Collection = 4,
-        Default = 5,
-        Disable = 6,
-        Elements = 7,
-        Embedded = 8,
-        Enum = 9,
-        Final = 10,
-        Flattenable = 11,
-        ForceSerialize = 12,
-        FullType = 13,
-        HidePublic = 14,
-        IndexedCollection = 15,
-        Inline = 16,
-        InstantiateIfMissing = 17,
-        KeepInstance = 18,
-        LinkContent = 19,
-        New = 20,
-        NewByPointer = 21,
-        NewIfNull = 22,
-        NewObject = 23,
-        NoDynamicSerialization = 24,
-        NoElement = 25,
-        NoNameSpecific = 26,
-        NoSerializeHighlight = 27,
-        NoSerializeIfNull = 28,
-        NoType = 29,
-        ObjRef = 30,
-        Packed = 31,
-        Persistent = 32,
-        Pointer = 33,
-        Polymorphic = 34,
-        ReadArrayElement = 35,
-        ReadOnly = 36,
-        Reference = 37,
-        RefType = 38,
-        Reuse = 39,
-        SkipInit = 40,
-        StringItems = 41,
-        SubObject = 42,
-        UseIL = 43,
+        Array = 0x1,
+        ArrayElement = 0x2,
+        Binary = 0x4,
+        Collection = 0x8,
+        Default = 0x10,
+        Disable = 0x20,
+        Elements = 0x40,
+        Embedded = 0x80,
+        Enum = 0x100,
+        Final = 0x200,
+        Flattenable = 0x400,
+        ForceSerialize = 0x800,
+        FullType = 0x1000,
+        HidePublic = 0x2000,
+        IndexedCollection = 0x4000,
+        Inline = 0x8000,
+        InstantiateIfMissing = 0x10000,
+        KeepInstance = 0x20000,
+        LinkContent = 0x40000,
+        New = 0x80000,
+        NewByPointer = 0x100000,
+        NewIfNull = 0x200000,
+        NewObject = 0x400000,
+        NoDynamicSerialization = 0x800000,
+        NoElement = 0x1000000,
+        NoNameSpecific = 0x2000000,
+        NoSerializeHighlight = 0x4000000,
+        NoSerializeIfNull = 0x8000000,
+        NoType = 0x10000000,
+        ObjRef = 0x20000000,
+        Packed = 0x40000000,
+        Persistent = 0x80000000L,
+        Pointer = 0x100000000L,
+        Polymorphic = 0x200000000L,
+        ReadArrayElement = 0x400000000L,
+        ReadOnly = 0x800000000L,
+        Reference = 0x1000000000L,
+        RefType = 0x2000000000L,
+        Reuse = 0x4000000000L,
+        SkipInit = 0x8000000000L,
+        StringItems = 0x10000000000L,
+        SubObject = 0x20000000000L,
+        UseIL = 0x40000000000L,
     }
     [System.Flags]
     public enum PainterFlags
     {
-        AdvancedDib = 0,
-        BorderColor = 1,
-        ExternalCorners = 2,
-        GradientList = 3,
-        InternalLine = 4,
-        InternalRect = 5,
-        InternalRectExtra = 6,
-        InternalRectObj = 7,
-        MaskExternal = 8,
-        MaskRequired = 9,
-        MaskScale = 10,
-        MaskShown = 11,
+        AdvancedDib = 0x1,
+        BorderColor = 0x2,
+        ExternalCorners = 0x4,
+        GradientList = 0x8,
+        InternalLine = 0x10,
+        InternalRect = 0x20,
+        InternalRectExtra = 0x40,
+        InternalRectObj = 0x80,
+        MaskExternal = 0x100,
+        MaskRequired = 0x200,
+        MaskScale = 0x400,
+        MaskShown = 0x800,
     }
     [System.Flags]
     public enum PersFlags
     {
         None = 0,
-        Copy = 1,
-        DoubleQuoteCfxAssemblyNames = 2,
-        ForGetParams = 3,
-        ForSetParams = 4,
-        Indent = 5,
-        Precise = 6,
-        Read = 7,
-        RegRead = 8,
-        Strict = 9,
-        Version = 10,
+        Copy = 0x1,
+        DoubleQuoteCfxAssemblyNames = 0x2,
+        ForGetParams = 0x4,
+        ForSetParams = 0x8,
+        Indent = 0x10,
+        Precise = 0x20,
+        Read = 0x40,
+        RegRead = 0x80,
+        Strict = 0x100,
+        Version = 0x200,
+        BackwardsCompatible = 0x400,
+        NoNsConvert = 0x800,
+        Merge = 0x1000,
     }
     [System.Flags]
     public enum RandomFlags
     {
         None = 0,
-        Invalidate = 1,
+        Invalidate = 0x1,
     }
     [System.Flags]
     public enum RealTimeFlags
     {
         None = 0,
-        AddingValuesAdd = 1,
-        AddingValuesInsert = 2,
-        BufferFull = 3,
-        FastScroll = 4,
+        AddingValuesAdd = 0x1,
+        AddingValuesInsert = 0x2,
+        BufferFull = 0x4,
+        FastScroll = 0x8,
     }
     [System.Flags]
     public enum RepaintFlags
@@ -754,35 +798,35 @@ namespace ChartFX.WinForms.Internal
     public enum SmoothFlags
     {
         None = 0,
-        All = 1,
-        Antialiasing = 2,
-        TextAntialiasing = 3,
+        All = 0x1,
+        Antialiasing = 0x2,
+        TextAntialiasing = 0x4,
     }
     [System.Flags]
     public enum TitleFlags
     {
-        Custom = 0,
-        FixedDock = 1,
-        ForceResize = 2,
-        HasAxisMarks = 3,
-        Hidden = 4,
-        IgnoreLayout = 5,
-        PlotAreaOnly = 6,
-        RichText = 7,
-        ScaleAxisStyle = 8,
-        SetDock = 9,
-        Showing = 10,
-        ShowPending = 11,
+        Custom = 0x1,
+        FixedDock = 0x2,
+        ForceResize = 0x4,
+        HasAxisMarks = 0x8,
+        Hidden = 0x10,
+        IgnoreLayout = 0x20,
+        PlotAreaOnly = 0x40,
+        RichText = 0x80,
+        ScaleAxisStyle = 0x100,
+        SetDock = 0x200,
+        Showing = 0x400,
+        ShowPending = 0x800,
     }
     [System.Flags]
     public enum ToolBarFlags
     {
-        Dirty2 = 0,
-        Hidden = 1,
-        LayoutPending = 2,
-        MenuOpen = 3,
-        NoImages = 4,
-        Vertical = 5,
+        Dirty2 = 0x1,
+        Hidden = 0x2,
+        LayoutPending = 0x4,
+        MenuOpen = 0x8,
+        NoImages = 0x10,
+        Vertical = 0x20,
     }
     public interface IAdornment : IDisposable
     {
@@ -806,12 +850,14 @@ namespace ChartFX.WinForms.Internal
     }
     public interface IAmbient
     {
+        CultureInfo Culture { get; }
+        void Repaint(RepaintFlags flags);
         void SetFocus();
     }
     public interface IAmbientDisplay
     {
         Font AmbientFont { get; }
-        void Repaint();
+        void Repaint(RepaintFlags flags);
         Color GetElementColor(ElementColor color);
         int LogicalToPhysical(int size);
         void ShowContextMenu(Point location, IUIObject component, bool fromKeyboard);
@@ -929,7 +975,7 @@ namespace ChartFX.WinForms.Internal
         PropertyDescriptorCollection CurrentDataSourceColumns { get; }
         PropertyDescriptorCollection GetDataSourceColumns(object dataSource);
     }
-    public interface IDataArrayEx
+    public interface IDataArrayEx : IDataArray
     {
         void ReorderSeries(int[] colorOrder);
         void RemoveSeries(int series);
@@ -938,6 +984,7 @@ namespace ChartFX.WinForms.Internal
     }
     public interface IDataEx : IData
     {
+        int Points { get; }
         void AdjustSize(IDataArrayEx array, int series, int point);
         void FitNewValue(int fromSeries, int toSeries, bool xValue, double val);
         void RandomIfNeeded(RandomFlags randomFlags);
@@ -1123,7 +1170,7 @@ namespace ChartFX.WinForms.Internal
     }
     public interface ILicenseKeySource
     {
-        string a(Type A_0, string A_1, ref LicenseFlags A_2);
+        string GetLicense(Type type, string caller, ref LicenseFlags reason);
     }
     public interface ILink
     {
@@ -1140,6 +1187,7 @@ namespace ChartFX.WinForms.Internal
         void SetItem(int[] indexes, object item);
         void EnumeratedItemToIndex(object item, out int[] indexes, out object pureItem);
         object ItemFromIndex(int[] indexes);
+        void Clear();
     }
     public interface IPaintDCHost
     {
