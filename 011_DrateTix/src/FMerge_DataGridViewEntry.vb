@@ -48,6 +48,12 @@ Partial Public Class FMerge_DataGridViewEntry
         DoubleBuffered = True
     End Sub
 
+    ''' <summary>The designers create the grid with the form's component container.</summary>
+    Public Sub New(ByVal container As System.ComponentModel.IContainer)
+        MyClass.New()
+        If container IsNot Nothing Then container.Add(Me)
+    End Sub
+
     ''' <summary>
     ''' True gives the grid a menu with Delete Row and Delete All Rows, raised to the screen as
     ''' RowDelete_Click and RowDeleteAll_Click.

@@ -38,24 +38,6 @@ Public Class BlendFill
         mFinishColor = finishColor
     End Sub
 
-    Public ReadOnly Property Style() As BlendStyle
-        Get
-            Return mStyle
-        End Get
-    End Property
-
-    Public ReadOnly Property StartColor() As Color
-        Get
-            Return mStartColor
-        End Get
-    End Property
-
-    Public ReadOnly Property FinishColor() As Color
-        Get
-            Return mFinishColor
-        End Get
-    End Property
-
     ''' <summary>
     ''' Paints the blend over the rectangle.
     ''' </summary>

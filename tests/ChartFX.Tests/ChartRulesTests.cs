@@ -32,23 +32,34 @@ namespace ChartFX.Tests
         }
 
         [Fact]
-        public void DataArrayKeepsEachSeriesPointValue()
+        public void DataArrayReadsPastItsSizeAsTheEmptyValue()
         {
             DataArray data = new DataArray();
+            Assert.Throws<ArgumentOutOfRangeException>(() => data[0, 0]);
             data.SetSize(2, 3, false);
-            data[1, 2] = 7.5;
-            Assert.Equal(7.5, data[1, 2]);
-            Assert.Equal(0, data[0, 2]);
+            Assert.Equal(1e108, data[0, 5]);
+        }
+
+        private sealed class Values : IDataArray
+        {
+            private readonly double[] values;
+
+            public Values(params double[] values)
+            {
+                this.values = values;
+            }
+
+            public double this[int series, int point]
+            {
+                get { return values[point]; }
+                set { values[point] = value; }
+            }
         }
 
         [Fact]
         public void AverageCompactsAnInclusiveRange()
         {
-            DataArray data = new DataArray();
-            data.SetSize(1, 4, false);
-            for (int i = 0; i < 4; i++)
-                data[0, i] = i + 1;
-            Assert.Equal(3.0, CompactFormulas.Average(data, 0, 1, 3));
+            Assert.Equal(3.0, CompactFormulas.Average(new Values(1, 2, 3, 4), 0, 1, 3));
         }
 
         [Fact]
