@@ -23,8 +23,6 @@ Partial Public Class FMerge_DataGridViewEntry
     Friend mLookupHiddenField As String = ""
     Friend mLookupDisplayField As String = ""
     Friend mLookupValidating As Boolean = True
-    Friend mLookupAssemblyName As String = ""
-    Friend mLookupFormName As String = ""
 
     'Number box of the cell being edited
     Friend mAllowNegative As Boolean = True
@@ -34,7 +32,6 @@ Partial Public Class FMerge_DataGridViewEntry
     'Drop-down of the cell being edited
     Friend mDropMaxLength As Integer
     Friend mDropForeColor As Color = Color.Black
-    Friend mDropSelectionColor As Color = Color.RoyalBlue
     Friend mDropDetailsForm As Form
     Friend mDropExtra As String = ""
 
@@ -125,8 +122,6 @@ Partial Public Class FMerge_DataGridViewEntry
         mLookupHiddenField = "" & strHiddenField
         mLookupDisplayField = "" & strDisplayField
         mLookupValidating = bValidating
-        mLookupAssemblyName = "" & strAssemblyName
-        mLookupFormName = "" & strFormName
     End Sub
 
     ''' <summary>
@@ -140,7 +135,7 @@ Partial Public Class FMerge_DataGridViewEntry
     End Sub
 
     ''' <summary>
-    ''' Sets the drop-down cell about to be edited: its longest text and colours; with
+    ''' Sets the drop-down cell about to be edited: its longest text and text colour; with
     ''' bDropDown, F4 opens fDetailsForm for the cell (handed strExtra in its Tag).
     ''' </summary>
     Public Sub AddDropDownData(ByVal strMaxLength As String, ByVal intDecimal As Integer, ByVal cForeColor As Color, _
@@ -149,7 +144,6 @@ Partial Public Class FMerge_DataGridViewEntry
                                ByVal dtblNotesCell As DataTable, ByVal strCheck As String, ByVal dgv As DataGridView)
         mDropMaxLength = Val(strMaxLength)
         mDropForeColor = cForeColor
-        mDropSelectionColor = cSelectionColor
         mDropDetailsForm = IIf(bDropDown, fDetailsForm, Nothing)
         mDropExtra = strExtra
     End Sub

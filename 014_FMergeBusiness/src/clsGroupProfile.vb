@@ -144,11 +144,6 @@ Public Class clsGroupProfile
                 End With
             End If
 
-            ' Segments in use cannot be switched off here.
-            chkIndustries.Enabled = Not chkIndustries.Checked
-            chkCustomerLocation.Enabled = Not chkCustomerLocation.Checked
-            chkCustomerAssets.Enabled = Not chkCustomerAssets.Checked
-
             Dim pclsSecurity As New FMergeSecurity.clsSecurity
             Dim pclsEntity As New clsEntity
             Dim iEntityUsed As Integer = CInt(pclsEntity.gf_RetrieveEntityCount())
@@ -184,7 +179,7 @@ Public Class clsGroupProfile
     End Function
 
     ''' <summary>
-    ''' The group name, a segment, every default account, the currency, a cash-flow and a
+    ''' The group name, every default account, the currency, a cash-flow and a
     ''' transaction frequency must be given; the first one missing is flagged and its tab shown.
     ''' </summary>
     Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtGroupName As FMerge_TextBox, _
@@ -202,12 +197,6 @@ Public Class clsGroupProfile
 
             If txtGroupName.Text.Trim = "" Then
                 ErrorProvider.SetError(txtGroupName, resourcesError.GetString("CompanyNameBlank"))
-                Return False
-            End If
-
-            If Not (chkIndustries.Checked Or chkCustomerLocation.Checked Or chkCustomerAssets.Checked) Then
-                pf_ShowTab(TabDetails, chkIndustries)
-                ErrorProvider.SetError(chkIndustries, resourcesError.GetString("SegmentBlank"))
                 Return False
             End If
 

@@ -16,7 +16,7 @@ Partial Public Class clsNewCompanyWizard
     Private dtCustomizeReport As DataTable
     Private dtCustomizeReportDetail As DataTable
     Private dtTrxHeaderTemplate1 As DataTable
-    Private pclsGroupProfile As clsGroupProfile
+    Private pclsGroupProfile As New clsGroupProfile
 #Region "Create Cash Flow Transaction Header"
     ''' <summary>
     ''' Copies each template cash-flow transaction header into the new group, then copies its

@@ -857,7 +857,7 @@ namespace ChartFX.WinForms.Internal
     public interface IAmbientDisplay
     {
         Font AmbientFont { get; }
-        void Repaint(RepaintFlags flags);
+        void Repaint();
         Color GetElementColor(ElementColor color);
         int LogicalToPhysical(int size);
         void ShowContextMenu(Point location, IUIObject component, bool fromKeyboard);
@@ -945,6 +945,7 @@ namespace ChartFX.WinForms.Internal
     }
     public interface IContainerX : ILinkHost
     {
+        AttributesBase GetAttributesBase(int series, int point, object item);
         LicenseTypes CheckExtension(string feature, out string error);
         string [] PaletteNames { get; set; }
         void SetDirty();
@@ -956,6 +957,7 @@ namespace ChartFX.WinForms.Internal
     }
     public interface IData
     {
+        SeriesAttributesCollection GetSeriesAttributes();
         ILabelCollection GetValuesLegend(bool forceAlloc);
         int GetPointIndex(int point);
         int GetPointIndexFromOffset(int point);
@@ -1004,6 +1006,8 @@ namespace ChartFX.WinForms.Internal
     }
     public interface IDataProviderEx : IDataProvider
     {
+        object GetDataSource(Chart chart);
+        FieldMapCollection TransformFieldMap(FieldMapCollection fieldMap);
         PropertyDescriptorCollection PostColumnItems();
         bool DynamicSeriesIndex { get; }
         IDataProvider DataProvider { get; }
@@ -1099,6 +1103,7 @@ namespace ChartFX.WinForms.Internal
     }
     public interface IHighlightManager
     {
+        void ApplyHighlight(AttributesBase attrib);
         void HighlightItem(object item, HighlightEventArgs ea);
         void OnMouseMove(int x, int y, IHighlightSource source);
         void OnMouseHover(object sender, IHighlightSource source);
@@ -1149,6 +1154,7 @@ namespace ChartFX.WinForms.Internal
     }
     public interface ILegendItemCollection
     {
+        bool GetHighlightArgs(Chart sender, int point, HighlightEventArgs args);
         bool ShowInLegend { get; }
         int CountVisible();
         bool HasKeyLegends { get; }
@@ -1227,6 +1233,7 @@ namespace ChartFX.WinForms.Internal
     }
     internal interface IPropertyPageProvider : IUIObject
     {
+        OptionsPage[] a(ChartFX.WinForms.Internal.UI.OptionsDialog ptc);
     }
     public interface IRequiresAmbient
     {
@@ -1242,6 +1249,7 @@ namespace ChartFX.WinForms.Internal
     }
     public interface IScrollBarContainer
     {
+        void UpdateScrollPosition(EmbeddedScrollBar scrollBar);
     }
     public interface IToolBar
     {

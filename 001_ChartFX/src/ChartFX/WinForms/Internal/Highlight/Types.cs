@@ -11,9 +11,11 @@ namespace ChartFX.WinForms.Internal.Highlight
 {
     public interface IHighlightObject
     {
+        bool IsHighlight(Chart chart, object obj, HighlightEventArgs e);
     }
     public interface IHighlightSource
     {
+        bool IsHighlight(Chart chart, Point point, HighlightEventArgs args);
         void ResetMouse();
     }
 }
