@@ -83,12 +83,12 @@ internal interface ILayoutObserver
 /// </summary>
 internal interface ILicenseInfo
 {
-    bool GetThrottle { get; }
-    bool IsLicensed { get; }
-    string HasValidationFailure { get; }
-    string GetModeCode { get; }
-    string BuildSerial { get; }
-    int IsTrialExpired { get; }
+    bool GetThrottle();
+    bool IsExpired();
+    string HasValidationFailure();
+    string GetModeCode();
+    string BuildSerial();
+    int IsTrialExpired();
 }
 
 /// <summary>

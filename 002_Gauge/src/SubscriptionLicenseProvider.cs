@@ -95,7 +95,7 @@ internal sealed class SubscriptionLicenseProvider : LicenseProvider, ILicenseKey
 	/// Reads the default value of HKCR\Licenses\&lt;name&gt;[\subKey]. Each kind of failure reports
 	/// a different code in result and returns null.
 	/// </summary>
-	string ILicenseKeyReader.ReadLicenseKey(Type type, string subKey, ref iy result)
+	string ILicenseKeyReader.ReadKey(Type type, string subKey, ref iy result)
 	{
 		string text = ak.a(type, "License.txt");
 		string text2 = "Licenses\\" + text;

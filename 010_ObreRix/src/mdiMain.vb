@@ -1,3 +1,5 @@
+Imports FMergeBusiness
+
 ''' <summary>
 ''' The main window: every screen opens inside it, clsMain.CreateMenu fills its menu from M_Menu,
 ''' and the company and period chosen show in its status bar.

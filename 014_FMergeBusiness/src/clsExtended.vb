@@ -1493,7 +1493,7 @@ Public Class clsExtended
         Try
             Dim InFile As System.IO.FileStream = File.OpenRead(sLocation)
             Dim OutFile As System.IO.FileStream = File.Create(sLocation + ".bz")
-            BZip2.Compress(InFile, OutFile, 4026)
+            BZip2.Compress(InFile, OutFile, True, 4026)
 
             InFile.Close()
 
@@ -1516,7 +1516,7 @@ Public Class clsExtended
             Dim sExportFileName As String = System.IO.Path.GetDirectoryName(sLocation) & "\" & Path.GetFileNameWithoutExtension(sLocation)
             Dim OutFile As System.IO.FileStream = File.Create(sExportFileName)
 
-            BZip2.Decompress(InFile, OutFile)
+            BZip2.Decompress(InFile, OutFile, False)
 
             InFile.Close()
             OutFile.Close()

@@ -60,7 +60,7 @@ Partial Public Class clsImport
                         ' @Fin_HistoricalValueCodeReturn.
                         cmd.Value = 0
                         Cmd3.Value = gCompanyCode
-                        cmd1.Value = pf_EntityCode(clsExtended.IsDBNumberNull(.Rows(i)("EntityCode")))
+                        cmd1.Value = pf_EntityCodeTrans(clsExtended.IsDBNumberNull(.Rows(i)("EntityCode")))
                         Cmd5.Value = clsExtended.IsDBStrNull(.Rows(i)("HistoricalValueCode"))
                         Cmd6.Value = clsExtended.IsDBStrNull(.Rows(i)("HistoricalValueDesc"))
                         Cmd7.Value = pf_Period(clsExtended.IsDBStrNull(.Rows(i)("Fin_Period_Code")))

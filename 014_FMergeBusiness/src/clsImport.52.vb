@@ -517,7 +517,7 @@ Partial Public Class clsImport
                         lobj_param_GroupCode.Value = gCompanyCode
                         ' The backed-up entity code is passed through pf_EntityCode rather than
                         ' sent as it is. IsDBStrNull is applied first.
-                        lobj_param_EntityCode.Value = pf_EntityCode(IsDBStrNull(.Rows(li_idx).Item("Fin_Entity_Main_Code")))
+                        lobj_param_EntityCode.Value = pf_EntityCodeTrans(IsDBStrNull(.Rows(li_idx).Item("Fin_Entity_Main_Code")))
                         ' StartRow goes through IsDBNumberNull and the text columns through
                         ' IsDBStrNull, so DBNull in the backup is not passed directly to the
                         ' procedure.

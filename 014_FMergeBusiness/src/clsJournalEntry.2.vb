@@ -327,7 +327,7 @@ Partial Public Class clsJournalEntry
                 ' The reversal posts into the next period, so that period's year must not be
                 ' locked. This failure is shown as a message box as well as through
                 ' BatchErrorStatus.
-                If gf_IsYearLock(dtp.Value.gf_Period) Then
+                If gf_IsYearLock(gf_Period(dtp.Value)) Then
                     gclsError.gf_ErrorHandler("YearLockAutoReversal", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
                     BatchErrorStatus = resourcesError.GetString("YearLockAutoReversal")
                     Return False

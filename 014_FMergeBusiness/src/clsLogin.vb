@@ -121,7 +121,7 @@ Public Class clsLogin
 
                     gLoginId = .Rows(0).Item("LoginId")
                     gGroupName = .Rows(0).Item("UserLogin")
-                    gLoginName = .Rows(0).Item("UserName")
+                    globalModule.gLoginName = .Rows(0).Item("UserName")
 
                     intLoginId = CInt(gLoginId)
 

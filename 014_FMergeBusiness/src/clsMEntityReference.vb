@@ -3,6 +3,7 @@ Imports System.Windows.Forms
 
 Public Class clsMEntityReference
     Inherits FMergeBusiness.clsData
+    Private Const sEmpty As String = ""
 
 
 #Region "Overridable Function"

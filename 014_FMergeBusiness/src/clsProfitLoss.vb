@@ -2514,7 +2514,7 @@ Public Class clsProfitLoss
                 ' off. For example, codes 12 and 40 give "12,40". At least one row must be
                 ' selected, as gf_SegmentErrorValidate checks. With none, Left is given a length
                 ' of -1 and the error ends in the catch below.
-                sFinEntityCode = Left(sFinEntityCode, Len(sFinEntityCode) - 1)
+                sFinEntityCode = Strings.Left(sFinEntityCode, Len(sFinEntityCode) - 1)
             End If
 
             param_FinGroup.Value = gCompanyCode

@@ -26,7 +26,7 @@ Partial Public Class clsRptFormSetting
 
             ' If the file exists, its tables are loaded as they are. Otherwise both tables are
             ' built empty and written at once, so later starts read the file.
-            If gf_DetermineIfFileExists(sRptDSPath) Then
+            If System.IO.File.Exists(sRptDSPath) Then
                 Dim fsReadXml As New System.IO.FileStream(sRptDSPath, System.IO.FileMode.Open)
 
                 lDSRptSetting.ReadXml(fsReadXml)

@@ -84,7 +84,7 @@ Public Class clsRptInterIntraError : Inherits clsData
             stRDLCFileName = "Rpt_JEInterIntraError.rdlc"
             ' Runs after the default is chosen, so a default name goes through the same character
             ' removal.
-            gs_RemoveSpecialCharacter(stOutputFileName)
+            gs_ReplaceFileNameNotAllowSpecialChar(stOutputFileName)
 
 
             pItemP3D = New SqlParameter("@GroupCode", SqlDbType.Int)

@@ -139,7 +139,7 @@ Public Class clsTrialBalance
             dsReport.Tables(0).Columns.Add("EntityHistoryCode")
             ' The entity text becomes the report's entity caption, and the period caption is left
             ' empty.
-            gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, cboEntity.Text, "").ShowForm()
+            ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, cboEntity.Text, ""))
         Catch ex As Exception
 
         End Try
@@ -177,7 +177,7 @@ Public Class clsTrialBalance
             prmRemoveZero.Value = chkRemoveZero.Checked
 
             dsReport = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_TrialBalance_Details", prmGroup, prmEntity, prmFromPeriod, prmToPeriod, prmLevel, prmRemoveZero)
-            gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, cboEntity.Text, "").ShowForm()
+            ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, cboEntity.Text, ""))
         Catch ex As Exception
 
         End Try
@@ -216,7 +216,7 @@ Public Class clsTrialBalance
             Dim strReportPath As String = "Rpt_TrialBalance.rdlc"
             Dim strDataSource As String = "DS_Temp_Rpt_QuanliyingSummary"
 
-            gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, cboEntity.Text, "").ShowForm()
+            ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, cboEntity.Text, ""))
         Catch ex As Exception
 
         End Try
@@ -270,7 +270,7 @@ Public Class clsTrialBalance
 
             dsReport = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_TrialBalance_Disposal", prmGroup, prmEntity, prmToPeriod, prmLevel, prmJournal, prmRemoveZero,
                                                         prmSType, prmDisposalType, prmTrxDate, prmFromOther)
-            gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strTitle, strDataSource, strReportPath, cboEntity.Text, "").ShowForm()
+            ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strTitle, strDataSource, strReportPath, cboEntity.Text, ""))
         Catch ex As Exception
 
         End Try
@@ -446,7 +446,7 @@ Public Class clsTrialBalance
             ' data is returned and nothing is shown. A caller reading the result cannot tell the
             ' first case from a failure, which also returns Nothing.
             If bData = False Then
-                gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, strEntity, strPeriodDesc).ShowForm()
+                ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, strEntity, strPeriodDesc))
                 Return Nothing
             End If
             Return dsReport
@@ -482,7 +482,7 @@ Public Class clsTrialBalance
             prmDisposal.Value = 0
 
             dsReport = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_Associates_TrialBalance", prmGroup, prmEntity, prmFromPeriod, prmToPeriod, prmLevel, prmRemoveZero, prmDisposal)
-            gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, cboEntity.Text, "").ShowForm()
+            ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, cboEntity.Text, ""))
         Catch ex As Exception
 
         End Try
@@ -520,7 +520,7 @@ Public Class clsTrialBalance
             prmRemoveZero.Value = chkRemoveZero.Checked
 
             dsReport = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_Associates_TrialBalance_Details", prmGroup, prmEntity, prmFromPeriod, prmToPeriod, prmLevel, prmRemoveZero)
-            gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, cboEntity.Text, "").ShowForm()
+            ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, cboEntity.Text, ""))
         Catch ex As Exception
 
         End Try
@@ -556,7 +556,7 @@ Public Class clsTrialBalance
             prmEntityHisCode.Value = cboSelection.Text("EntityHistoryCode")
 
             dsReport = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_Associates_AcqDisp_TrialBalance", prmGroup, prmEntity, prmTrxDate, prmAssociateType, prmEntityHisCode)
-            gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, cboEntity.Text, "").ShowForm()
+            ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, strReportTitle, strDataSource, strReportPath, cboEntity.Text, ""))
         Catch ex As Exception
 
         End Try

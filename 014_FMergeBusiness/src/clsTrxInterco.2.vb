@@ -207,7 +207,7 @@ Partial Public Class clsTrxInterco
             End If
 
             'Percentage
-            If numPercentage.Text.IsDBNumberNull <= 0 Or numPercentage.Text.IsDBNumberNull > 100 Then
+            If IsDBNumberNull(numPercentage.Text) <= 0 Or IsDBNumberNull(numPercentage.Text) > 100 Then
                 ErrorProvider.SetError(numPercentage, resourcesError.GetString("InvalidPercentage"))
                 gf_Validate = False
                 Exit Function

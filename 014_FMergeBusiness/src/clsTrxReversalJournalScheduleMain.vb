@@ -2,6 +2,11 @@ Imports System.Data.SqlClient
 Imports System.Windows.Forms
 Partial Public Class clsTrxReversalJournalScheduleMain
     Inherits clsData
+    ' Names of the lookup and result grid columns read by column name.
+    Private Const Fin_COA_Code As String = "Fin_COA_Code", Description As String = "Description", Debit As String = "Debit", Credit As String = "Credit"
+    Private NotInheritable Class CodeDescription
+        Public Const Code As String = "Code"
+    End Class
     Private pclsTrxGoodwillScheduleMain As New clsTrxGoodwillScheduleMain
     Private pclsChartOfAccount As New clsCOA_LevelFour
     Private gclsReport As New MelbeTor.clsReportView

@@ -182,9 +182,9 @@ Public Class clsTrx_COAMap_Additional
             _ds = gf_ExecuteDataset(_strSQLSTring)
             If _ds.Tables(0).Rows.Count > 0 Then
                 _strNewAccountCode = CStr(_ds.Tables(0).Rows(0)("COAMap_Code"))
-                pclsTrxCOAMapDetailsIndustries.gf_SaveRecord(_strNewAccountCode, dgvIndustry)
-                pclsCOAMapDetailsCountryCustomer.gf_SaveRecord(_strNewAccountCode, dgvCustomerLocation)
-                pclsTrxCOAMapDetailsCountryAssets.gf_SaveRecord(_strNewAccountCode, dgvCountry)
+                pclsTrxCOAMapDetailsIndustries.gf_SaveRecord(_strNewAccountCode, dgvIndustry, cboEntity.Text, CType(txtAccountCode, TextBox).Text.Trim(), "Trx_COAMap_Additional")
+                pclsCOAMapDetailsCountryCustomer.gf_SaveRecord(_strNewAccountCode, dgvCustomerLocation, cboEntity.Text, CType(txtAccountCode, TextBox).Text.Trim(), "Trx_COAMap_Additional")
+                pclsTrxCOAMapDetailsCountryAssets.gf_SaveRecord(_strNewAccountCode, dgvCountry, cboEntity.Text, CType(txtAccountCode, TextBox).Text.Trim(), "Trx_COAMap_Additional")
             End If
             Return True
         Catch ex As Exception

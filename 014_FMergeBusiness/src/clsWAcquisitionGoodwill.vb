@@ -15,6 +15,11 @@ Imports Microsoft.Office.Interop.Excel
 Public Class clsWAcquisitionGoodwill
     Inherits clsWProcessAssociate
 
+    ''' <summary>The amount gf_RetreiveAddAccAmt reads: 0 the remeasurement gain of a bargain purchase.</summary>
+    Public Enum enumType
+        GoodwillByBargainPurchase = 0
+    End Enum
+
     'Declare Class variable
     Private pclsChartOfAccount As New clsCOA_LevelFour
     ''' <summary>

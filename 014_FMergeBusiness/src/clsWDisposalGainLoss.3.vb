@@ -13,20 +13,20 @@ Partial Public Class clsWDisposalGainLoss
             ' Cost of investment is always shown as a positive amount, so -500 and 500 both give
             ' 500.
             If AcquisitionAmount < 0 Then AcquisitionAmount = AcquisitionAmount * -1
-            txtDisposalProceed.Text = numDisposalProceed.Text.FormatNumber
+            txtDisposalProceed.Text = clsExtended.FormatNumber(numDisposalProceed.Text)
             txtCostOfInvestment.Text = AcquisitionAmount
-            txtCostOfInvestment.Text = Math.Round(CDbl(txtCostOfInvestment.Text), 0).FormatNumber
+            txtCostOfInvestment.Text = clsExtended.FormatNumber(Math.Round(CDbl(txtCostOfInvestment.Text), 0))
             ' The result against the company is proceeds minus cost, rounded to whole units.
             ' Example: 1,200 - 500 = 700.
             txtDisposalCompany.Text = txtDisposalProceed.Text - txtCostOfInvestment.Text
-            txtDisposalCompany.Text = Math.Round(CDbl(txtDisposalCompany.Text), 0).FormatNumber
+            txtDisposalCompany.Text = clsExtended.FormatNumber(Math.Round(CDbl(txtDisposalCompany.Text), 0))
             ' The sign of other interest is flipped for display, so 300 is shown as -300.
             txtAcquisition.Text = numOtherInterst * -1
-            txtAcquisition.Text = txtAcquisition.Text.FormatNumber()
-            txtAmortised.Text = numAmortised.Text.FormatNumber()
-            txtRemeasurement.Text = txtGainLossRemeaurement.Text.FormatNumber
-            txtPostAcqReserveEquity.Text = txtPostAcqEquityInterest.Text.FormatNumber
-            txtRemainRsltGainRemeasurement.Text = numRemainTotalGainRemeasurementAmt.Text.FormatNumber
+            txtAcquisition.Text = clsExtended.FormatNumber(txtAcquisition.Text)
+            txtAmortised.Text = clsExtended.FormatNumber(numAmortised.Text)
+            txtRemeasurement.Text = clsExtended.FormatNumber(txtGainLossRemeaurement.Text)
+            txtPostAcqReserveEquity.Text = clsExtended.FormatNumber(txtPostAcqEquityInterest.Text)
+            txtRemainRsltGainRemeasurement.Text = clsExtended.FormatNumber(numRemainTotalGainRemeasurementAmt.Text)
             ' Each component is netted against its tax and rounded on its own before the three are
             ' added. Example: write-off 1,000 less tax 250 gives 750.
             GainLossOCI = IsDBNumberNull(numWriteOff.Text) - IsDBNumberNull(numWriteOffTax.Text)
@@ -37,7 +37,7 @@ Partial Public Class clsWDisposalGainLoss
             GainLossReserve = Math.Round(GainLossReserve)
             GainLossGoodwill = IsDBNumberNull(numOtherGoodwill.Text) - IsDBNumberNull(numOtherGoodwillTax.Text)
             GainLossGoodwill = Math.Round(GainLossGoodwill)
-            txtOCIItem.Text = (GainLossOCI + GainLossReserve + GainLossGoodwill).FormatNumber()
+            txtOCIItem.Text = clsExtended.FormatNumber((GainLossOCI + GainLossReserve + GainLossGoodwill))
 
             ' The caller's variable is ByRef, so clearing it first means that if the next line
             ' throws, the caller gets 0 rather than the figure from an earlier run.
@@ -46,7 +46,7 @@ Partial Public Class clsWDisposalGainLoss
             ' holds the negated other interest, so subtracting it adds that interest back.
             ' Example: 700 - (-300) + 0 - 100 - 50 + 0 + 750 = 1,600.
             numGainLossDisposal = (IsDBNumberNull(txtDisposalCompany.Text) - IsDBNumberNull(txtAcquisition.Text)) + (IsDBNumberNull(txtAmortised.Text)) - (IsDBNumberNull(txtRemeasurement.Text)) - IsDBNumberNull(txtPostAcqReserveEquity.Text) + IsDBNumberNull(txtRemainRsltGainRemeasurement.Text) + IsDBNumberNull(txtOCIItem.Text)
-            txtDisposalGroup.Text = numGainLossDisposal.FormatNumber
+            txtDisposalGroup.Text = clsExtended.FormatNumber(numGainLossDisposal)
 
         Catch ex As Exception
 
@@ -208,21 +208,21 @@ Partial Public Class clsWDisposalGainLoss
                     ' A net debit goes in column 2. A net credit is shown as a positive figure in
                     ' column 3. Example: a net of -400 gives debit 0 and credit 400.
                     If amtRetainEarning > 0 Then
-                        .Cells(2).Value = amtRetainEarning.FormatNumber(True)
-                        .Cells(3).Value = 0.FormatNumber(True)
+                        .Cells(2).Value = clsExtended.FormatNumber(amtRetainEarning, True)
+                        .Cells(3).Value = clsExtended.FormatNumber(0, True)
                     Else
-                        .Cells(2).Value = 0.FormatNumber(True)
-                        .Cells(3).Value = (amtRetainEarning * -1).FormatNumber(True)
+                        .Cells(2).Value = clsExtended.FormatNumber(0, True)
+                        .Cells(3).Value = clsExtended.FormatNumber((amtRetainEarning * -1), True)
                     End If
                     ' The multiplier is 1, so the base columns equal the amounts, rounded to whole
                     ' units.
                     .Cells(4).Value = 1
                     .Cells(5).Value = FormatNumber(.Cells(2).Value * .Cells(4).Value, True)
                     .Cells(6).Value = FormatNumber(.Cells(3).Value * .Cells(4).Value, True)
-                    .Cells(5).Value = Math.Round(CDbl(.Cells(5).Value), 0, MidpointRounding.AwayFromZero).FormatNumber
+                    .Cells(5).Value = clsExtended.FormatNumber(Math.Round(CDbl(.Cells(5).Value), 0, MidpointRounding.AwayFromZero))
                     ' Math.Round with no mode rounds a midpoint to even, so a base credit of 2.5
                     ' becomes 2, while the base debit above rounds 2.5 away from zero to 3.
-                    .Cells(6).Value = Math.Round(CDbl(.Cells(6).Value), 0).FormatNumber
+                    .Cells(6).Value = clsExtended.FormatNumber(Math.Round(CDbl(.Cells(6).Value), 0))
                 End With
             End If
             ' The account code, description and tag for this line come from the selected
@@ -240,17 +240,17 @@ Partial Public Class clsWDisposalGainLoss
                     .Cells(8).Value = ""
                     .Cells(8).Tag = ""
                     If amtOtherIncome > 0 Then
-                        .Cells(2).Value = amtOtherIncome.FormatNumber(True)
-                        .Cells(3).Value = 0.FormatNumber(True)
+                        .Cells(2).Value = clsExtended.FormatNumber(amtOtherIncome, True)
+                        .Cells(3).Value = clsExtended.FormatNumber(0, True)
                     Else
-                        .Cells(2).Value = 0.FormatNumber(True)
-                        .Cells(3).Value = (amtOtherIncome * -1).FormatNumber(True)
+                        .Cells(2).Value = clsExtended.FormatNumber(0, True)
+                        .Cells(3).Value = clsExtended.FormatNumber((amtOtherIncome * -1), True)
                     End If
                     .Cells(4).Value = 1
                     .Cells(5).Value = FormatNumber(.Cells(2).Value * .Cells(4).Value, True)
                     .Cells(6).Value = FormatNumber(.Cells(3).Value * .Cells(4).Value, True)
-                    .Cells(5).Value = Math.Round(CDbl(.Cells(5).Value), 0, MidpointRounding.AwayFromZero).FormatNumber
-                    .Cells(6).Value = Math.Round(CDbl(.Cells(6).Value), 0).FormatNumber
+                    .Cells(5).Value = clsExtended.FormatNumber(Math.Round(CDbl(.Cells(5).Value), 0, MidpointRounding.AwayFromZero))
+                    .Cells(6).Value = clsExtended.FormatNumber(Math.Round(CDbl(.Cells(6).Value), 0))
                 End With
             End If
 

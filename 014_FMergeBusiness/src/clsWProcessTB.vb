@@ -3,6 +3,21 @@ Imports DrateTix
 Imports System.Data.SqlClient
 Partial Public Class clsWProcessTB
 
+    ''' <summary>Return codes of the import-TB validation procedure, in the order gf_ValidateImportTB checks them.</summary>
+    Public Enum enumErrorType
+        COANotFound = 1
+        PervOpenTBNotExist
+        TBDataNotSameAsAudited
+        PervAcqPeriodNotExist
+        PervFiscTBNotExist
+        PervTBRawDataNotExist
+        InvalidAcqPeriodDetailOBTB
+        InvalidAcqPeriod
+        OBTBExist
+        NewAcqTBExist
+        InvalidPreviousTBorTBRawDataNotExist
+    End Enum
+
     Dim dtErrorList As New DataTable("ErrorList")
     Public pgTransactionYearType As String
     Private pclsTrialBalance As New clsTrialBalance

@@ -5,6 +5,13 @@ Imports DrateTix.clsExtend
 Imports Microsoft.VisualBasic
 
 Partial Public Class clsWSegmentDiscontinue : Inherits clsWProcessTB
+    Private pclsError As New clsError
+
+    ''' <summary>What failed in gf_ValidateRecordsBeforeImport: the file or its segments.</summary>
+    Public Enum clsEnum
+        ErrorFile = 1
+        ErrorSegment = 2
+    End Enum
 
 #Region "Windows API Functions for Caption"
 

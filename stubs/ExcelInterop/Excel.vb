@@ -710,6 +710,11 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class Worksheet
         Inherits _Worksheet
 
+        ''' <summary>A sheet of a workbook of its own, until the variable is given one of a workbook.</summary>
+        Public Sub New()
+            MyBase.New(New Workbook(New Application))
+        End Sub
+
         Friend Sub New(ByVal book As Workbook)
             MyBase.New(book)
         End Sub

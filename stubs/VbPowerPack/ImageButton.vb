@@ -103,10 +103,16 @@ Public Class ImageButton
         If mNormalImage IsNot Nothing Then Size = mNormalImage.Size
     End Sub
 
+    ''' <summary>
+    ''' The screens handle an image button's Click with the sender alone.
+    ''' </summary>
+    Public Shadows Event Click(ByVal sender As Object)
+
     Protected Overrides Sub OnClick(ByVal e As EventArgs)
         Dim frm As Form = FindForm()
         If frm IsNot Nothing AndAlso mDialogResult <> DialogResult.None Then frm.DialogResult = mDialogResult
         MyBase.OnClick(e)
+        RaiseEvent Click(Me)
     End Sub
 
     Protected Overrides Sub OnKeyUp(ByVal e As KeyEventArgs)

@@ -3,6 +3,7 @@ using System.ComponentModel;
 using System.Globalization;
 using System.IO;
 using ChartFX.WinForms;
+using ChartFX.WinForms.DataProviders;
 using ChartFX.WinForms.Internal;
 using Xunit;
 
@@ -29,6 +30,15 @@ namespace ChartFX.Tests
         public void PercentageTextParsesBackToAFraction()
         {
             Assert.Equal(0.25, Percent().Parse("25 %"), 10);
+        }
+
+        [Fact]
+        public void OnlyDateAndTimeFormatsCountAsDateTime()
+        {
+            ValueFormat format = Percent();
+            Assert.False(format.IsDateTime);
+            format.Format = AxisFormat.Time;
+            Assert.True(format.IsDateTime);
         }
 
         [Fact]
@@ -63,6 +73,19 @@ namespace ChartFX.Tests
         }
 
         [Fact]
+        public void TextProviderTypesNumericColumnsAndReadsTheirRows()
+        {
+            IDataProvider provider = new TextProvider(new StringReader("Name,Sales\nNorth,1.5\nSouth,2\n"));
+            PropertyDescriptorCollection columns = provider.GetItemProperties();
+            Assert.Equal(typeof(string), columns[0].PropertyType);
+            Assert.Equal(typeof(double), columns[1].PropertyType);
+            Assert.True(provider.MoveNext());
+            object row = provider.Current;
+            Assert.Equal("North", columns[0].GetValue(row));
+            Assert.Equal(1.5, columns[1].GetValue(row));
+        }
+
+        [Fact]
         public void BinaryWriterAndReaderRoundTripAValueFormat()
         {
             MemoryStream stream = new MemoryStream();
@@ -84,10 +107,38 @@ namespace ChartFX.Tests
         }
 
         [Fact]
+        public void XmlWriterAndReaderRoundTripAValueFormat()
+        {
+            MemoryStream stream = new MemoryStream();
+            ValueFormat saved = new ValueFormat();
+            saved.Format = AxisFormat.Scientific;
+            saved.Decimals = 4;
+            XmlPersistWriter writer = new XmlPersistWriter(stream, CultureInfo.InvariantCulture, PersFlags.None);
+            writer.Start(saved, "CFX", PersFlags.None);
+            ((IPersistable)saved).Serialize(false, writer);
+            writer.Dispose();
+
+            ValueFormat loaded = new ValueFormat();
+            XmlPersistReader reader = new XmlPersistReader(new MemoryStream(stream.ToArray()), loaded, CultureInfo.InvariantCulture);
+            reader.Start(loaded, "CFX", PersFlags.None);
+            ((IPersistable)loaded).Serialize(true, reader);
+            Assert.Equal(AxisFormat.Scientific, loaded.Format);
+            Assert.Equal(4, loaded.Decimals);
+        }
+
+        [Fact]
         public void ChartWithoutLicenceIsRefused()
         {
             LicenseContext context = new LicenseContext();
             Exception refused = Assert.Throws<LicenseException>(() => new ChartLicenseProvider().GetLicense(context, typeof(DataArray), null, true));
+            Assert.Contains("Couldn't get Run Time license", refused.Message);
+        }
+
+        [Fact]
+        public void GaugeWithoutLicenceIsRefused()
+        {
+            LicenseContext context = new LicenseContext();
+            Exception refused = Assert.Throws<LicenseException>(() => new SubscriptionLicenseProvider().GetLicense(context, typeof(SubscriptionLicense), null, true));
             Assert.Contains("Couldn't get Run Time license", refused.Message);
         }
     }

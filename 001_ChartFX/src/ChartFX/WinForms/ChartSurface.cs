@@ -146,6 +146,16 @@ namespace ChartFX.WinForms
 			return (core.ToolTips && this.mouseTracker == null);
 		}
 
+		bool IToolTipProvider.IsOnMe()
+		{
+			return false;
+		}
+
+		string IToolTipProvider.GetHelpTopic(Point point)
+		{
+			return null;
+		}
+
 		#region #ToolTipController
 
 		internal void ShowToolTip(string text)

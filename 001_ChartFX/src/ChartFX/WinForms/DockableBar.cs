@@ -309,6 +309,17 @@ namespace ChartFX.WinForms
 		{
 			return null;
 		}
+
+		// A bar shows no tool tips of its own; a bar that has them (the toolbar) implements these again.
+		bool IToolTipProvider.HasToolTips()
+		{
+			return false;
+		}
+
+		string IToolTipProvider.GetToolTipText(Point point)
+		{
+			return null;
+		}
 		
 		#endregion IToolTipProvider
 

@@ -11,7 +11,7 @@ namespace ChartFX.WinForms {
         private RegistryKey storage;
 
         public RegistryPersistReader(RegistryKey key, string name): base() {
-            // A missing subkey leaves storage null, which Start2 reports by returning false.
+            // A missing subkey leaves storage null, which Start reports by returning false.
             storage = key.OpenSubKey(name);
         }
 
@@ -74,7 +74,7 @@ namespace ChartFX.WinForms {
             storage.Close();
         }
 
-        public override bool Start2(object context, string className, PersFlags flags) {
+        public override bool Start(object context, string className, PersFlags flags) {
             if (storage == null)
                 return false;
             return base.Start(context, className, flags);

@@ -9,17 +9,11 @@ using ChartFX.WinForms.Internal.Highlight;
 
 namespace ChartFX.WinForms
 {
-    public sealed class GalleryAttribute : System.Attribute
-    {
-    }
     public enum AdornmentElement
     {
         BackgroundColor = 0,
         Chart = 1,
         Title = 2,
-    }
-    public class AdornmentLayout
-    {
     }
     [System.Flags]
     public enum AllowChanges
@@ -36,9 +30,6 @@ namespace ChartFX.WinForms
         Titles = 0x200,
         View3D = 0x400,
     }
-    public class Attributes3D
-    {
-    }
     public enum AxesStyle
     {
         None = 0,
@@ -46,23 +37,17 @@ namespace ChartFX.WinForms
         Frame3D = 2,
         Math = 3,
     }
-    public class AxisEventArgs
-    {
-    }
     public enum AxisFormat
     {
         None = 0,
-        Currency = 1,
-        Date = 2,
-        DateTime = 3,
-        LongDate = 4,
-        Number = 5,
-        Percentage = 6,
-        Scientific = 7,
-        Time = 8,
-    }
-    public class AxisLabelEventArgs
-    {
+        Number = 1,
+        Currency = 2,
+        Scientific = 3,
+        Percentage = 4,
+        Date = 5,
+        LongDate = 6,
+        Time = 7,
+        DateTime = 8,
     }
     [System.Flags]
     public enum AxisPaint
@@ -79,30 +64,12 @@ namespace ChartFX.WinForms
         NoBorder = 0x100,
         Title = 0x200,
     }
-    public class AxisPaintInfo
-    {
-    }
     public enum AxisPosition
     {
         Bottom = 0,
         Far = 1,
         Left = 2,
         Near = 3,
-    }
-    public class AxisSection
-    {
-    }
-    public class AxisSectionBase
-    {
-    }
-    public class AxisSectionCollection
-    {
-    }
-    public class AxisXCollection
-    {
-    }
-    public class AxisYCollection
-    {
     }
     public enum BarEvent
     {
@@ -116,9 +83,6 @@ namespace ChartFX.WinForms
         SetDoubleBuffer = 7,
         SizeChanged = 8,
         VisibleChanged = 9,
-    }
-    public class BarLayoutEventArgs
-    {
     }
     public enum BarShape
     {
@@ -136,35 +100,9 @@ namespace ChartFX.WinForms
         Raised = 3,
         Shadow = 4,
     }
-    public class BorderPaintState
-    {
-    }
-    public class BorderRegion
-    {
-        // statics: @as, a0, a1, a2, a3, a4, a5, a6, al, am, an, ao, ap, aq, ar, at, au, av, aw, ax, ay, az, Bottom, BottomLeft, BottomRight, c, Center, CenterLeft, CenterRight, g, Left, OuterBottomLeft, OuterBottomRight, OuterTopLeft, OuterTopRight, Right, Top, TopLeft, TopRight
-    }
-    public class BorderSegment
-    {
-    }
     public enum BorderStyle
     {
         None = 0,
-    }
-    public class CellAttributesCollection
-    {
-    }
-    public class CellStyle
-    {
-    }
-    public class ChangedByUserEventArgs
-    {
-    }
-    public class ChartDefaults
-    {
-        // statics: a, b, c, d, e, Extensions, g, h, i, k, l, m, o, p, q, r
-    }
-    public class ChartPane
-    {
     }
     [System.Flags]
     public enum ChartResources
@@ -188,12 +126,6 @@ namespace ChartFX.WinForms
     {
         Arrow = 0,
         Check = 1,
-    }
-    public class ColorBlender
-    {
-    }
-    public class Command
-    {
     }
     public enum CommandId
     {
@@ -265,9 +197,6 @@ namespace ChartFX.WinForms
         Zoom200 = 65,
         Zoom400 = 66,
     }
-    public class CommandPaint
-    {
-    }
     public enum CommandPaintStyle
     {
         Flat = 0,
@@ -281,15 +210,6 @@ namespace ChartFX.WinForms
         Hidden = 0x8,
         Selector = 0x10,
     }
-    public class CommandUIEventArgs
-    {
-    }
-    public class ConditionalAttributesCollection
-    {
-    }
-    public class ConditionalAttributesEventArgs
-    {
-    }
     public enum ContentLayout
     {
         Center = 0,
@@ -297,22 +217,10 @@ namespace ChartFX.WinForms
         Near = 2,
         Spread = 3,
     }
-    public class CustomLegendItemCollection
-    {
-    }
-    public class CustomPaintEventArgs
-    {
-    }
-    public class DataChangedEventArgs
-    {
-    }
     public enum DataElement
     {
         XValue = 0,
         YValue = 1,
-    }
-    public class DataSheet
-    {
     }
     public enum DockArea
     {
@@ -327,9 +235,6 @@ namespace ChartFX.WinForms
         External = 1,
         Flat = 2,
         Internal = 3,
-    }
-    public class DrawItemCmdEventArgs
-    {
     }
     public enum ExplodingMode
     {
@@ -407,9 +312,6 @@ namespace ChartFX.WinForms
         Text = 4,
         Xml = 5,
     }
-    public class GetTipEventArgs
-    {
-    }
     public enum GradientType
     {
         Angled = 0,
@@ -429,15 +331,9 @@ namespace ChartFX.WinForms
         LessThan = 4,
         Off = 5,
     }
-    public class HighlightDataGridAttributes
-    {
-    }
     public enum HighlightEvent
     {
         Url = 0,
-    }
-    public class HighlightLegendAttributes
-    {
     }
     [System.Flags]
     public enum HighlightModes
@@ -480,15 +376,6 @@ namespace ChartFX.WinForms
         Unknown = 1,
         Yes = 2,
     }
-    public class HighlightingEventArgs
-    {
-    }
-    public class HitTestContext
-    {
-    }
-    public class HitTestEventArgs
-    {
-    }
     public enum HitType
     {
         Adornment = 0,
@@ -512,9 +399,6 @@ namespace ChartFX.WinForms
         Title = 18,
         Zoom = 19,
     }
-    public class ImageBorderConverter
-    {
-    }
     public enum ImageBorderType
     {
         Arch = 0,
@@ -522,9 +406,6 @@ namespace ChartFX.WinForms
         RoundedShadow = 2,
         Solid = 3,
         Type3DExtrusion = 4,
-    }
-    public class ImageLocator
-    {
     }
     public enum ImageMode
     {
@@ -540,12 +421,6 @@ namespace ChartFX.WinForms
         Horizontal = 1,
         Vertical = 2,
     }
-    public class LabelAwareCollection
-    {
-    }
-    public class LabelCollection
-    {
-    }
     public enum LayoutClientState
     {
         Layout = 0,
@@ -553,35 +428,23 @@ namespace ChartFX.WinForms
         PreLayout = 2,
         PreLayoutPaint = 3,
     }
-    public class LegendItemAttributes
-    {
-    }
-    public class LegendItemAttributesCollection
-    {
-    }
+    [System.Flags]
     public enum LicenseScope
     {
-        All = 0,
-        Default = 1,
-        Deployment = 2,
-        Development = 3,
+        Default = 0,
+        Development = 0x1,
+        Deployment = 0x2,
+        All = Development | Deployment,
+        a = Default,
+        b = Development,
+        c = Deployment,
+        d = All,
     }
     public enum LicenseTypes
     {
         Expired = 0,
         Invalid = 1,
         Trial = 2,
-    }
-    public class Line
-    {
-        // statics: PaintLineSegment, PaintPointMarkers
-    }
-    public class Link
-    {
-        // statics: a
-    }
-    public class Margins
-    {
     }
     public enum MarkerShape
     {
@@ -598,30 +461,6 @@ namespace ChartFX.WinForms
         Triangle = 10,
         VerticalLine = 11,
         X = 12,
-    }
-    public class OptionsPage
-    {
-    }
-    public class PaneCollection
-    {
-    }
-    public class PercLabelInfo
-    {
-    }
-    public class PersonalizeAttributes
-    {
-    }
-    public class PointAttributes
-    {
-    }
-    public class PointAttributesCollection
-    {
-    }
-    public class PointLabelEventArgs
-    {
-    }
-    public class Printer
-    {
     }
     [System.Flags]
     public enum RadarOptions
@@ -643,24 +482,6 @@ namespace ChartFX.WinForms
         Loop = 0,
         Scroll = 1,
     }
-    public class RequiresAmbientCollection
-    {
-    }
-    public class ResourceContext
-    {
-    }
-    public class SectionAttributes
-    {
-    }
-    public class SeriesAttributes
-    {
-    }
-    public class SeriesIndexConverter
-    {
-    }
-    public class SeriesPointIndex
-    {
-    }
     public enum Shadow
     {
         None = 0,
@@ -681,9 +502,6 @@ namespace ChartFX.WinForms
         SunkenInner = 10,
         SunkenOuter = 11,
     }
-    public class SimpleBorderTypeConverter
-    {
-    }
     public enum Stacked
     {
         None = 0,
@@ -696,31 +514,8 @@ namespace ChartFX.WinForms
         Classic = 0,
         System = 1,
     }
-    public class TitleCollection
-    {
-    }
-    public class ToolBarItem
-    {
-    }
-    public class ToolTipController
-    {
-    }
-    public class UserZoomingEventArgs
-    {
-    }
-    public delegate void AxisEventHandler(object sender, AxisEventArgs e);
-    public delegate void AxisLabelEventHandler(object sender, AxisLabelEventArgs e);
-    public delegate void ChangedByUserEventHandler(object sender, ChangedByUserEventArgs e);
-    public delegate void CommandUIEventHandler(object sender, CommandUIEventArgs e);
     public delegate double CompactFormulaHandler(IDataArray data, int series, int startIndex, int endIndex);
-    public delegate void ConditionalAttributesEventHandler(object sender, ConditionalAttributesEventArgs e);
-    public delegate void CustomPaintEventHandler(object sender, CustomPaintEventArgs e);
-    public delegate void DataChangedEventHandler(object sender, DataChangedEventArgs e);
-    public delegate void GetTipEventHandler(object sender, GetTipEventArgs e);
     public delegate void HighlightEventHandler(object sender, HighlightEventArgs e);
-    public delegate void HighlightingEventHandler(object sender, HighlightingEventArgs e);
-    public delegate void HitTestEventHandler(object sender, HitTestEventArgs e);
-    public delegate void PointLabelEventHandler(object sender, PointLabelEventArgs e);
     public delegate void ProcessUrlEventHandler(object sender, ProcessUrlEventArgs e);
     /// <summary>Carries the object whose link was clicked to the ProcessUrl event.</summary>
     public class ProcessUrlEventArgs : EventArgs
@@ -735,7 +530,6 @@ namespace ChartFX.WinForms
             get { return this.uiObject; }
         }
     }
-    public delegate void UserZoomingEventHandler(object sender, UserZoomingEventArgs e);
     [System.Flags]
     public enum AxisStyles
     {
@@ -862,38 +656,38 @@ namespace ChartFX.WinForms
         NegativeValues = 0x8,
         XValues = 0x10,
     }
-    public interface IBorderAdornment
+    public partial interface IBorderAdornment
     {
     }
-    public interface IDataArray
+    public partial interface IDataArray
     {
         double this[int series, int point] { get; set; }
     }
-    public interface IScaleCalculator
+    public partial interface IScaleCalculator
     {
     }
     public enum Gallery
     {
         None = 0,
-        Area = 1,
+        Lines = 1,
         Bar = 2,
-        Bubble = 3,
-        Candlestick = 4,
-        Contour = 5,
-        Cube = 6,
-        Curve = 7,
-        CurveArea = 8,
-        Doughnut = 9,
-        Gantt = 10,
-        HighLowClose = 11,
-        Lines = 12,
-        OpenHighLowClose = 13,
-        Pareto = 14,
-        Pie = 15,
-        Pyramid = 16,
-        Radar = 17,
-        Scatter = 18,
-        Step = 19,
-        Surface = 20,
+        Area = 3,
+        Scatter = 4,
+        Pie = 5,
+        Curve = 6,
+        Pareto = 7,
+        Step = 8,
+        HighLowClose = 9,
+        Surface = 10,
+        Radar = 11,
+        Cube = 12,
+        Doughnut = 13,
+        Pyramid = 14,
+        Bubble = 15,
+        OpenHighLowClose = 16,
+        Candlestick = 17,
+        Contour = 18,
+        CurveArea = 19,
+        Gantt = 20,
     }
 }

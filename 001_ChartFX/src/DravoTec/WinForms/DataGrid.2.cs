@@ -13,8 +13,6 @@ using ChartFX.WinForms.Adornments;
 
 namespace ChartFX.WinForms
 {
-	[ToolboxItem(false)]
-	[TypeConverter(typeof(System.ComponentModel.ExpandableObjectConverter))]
 	public sealed partial class DataGrid : DockableBar, IRequiresAmbient, IPersistable, IUIObject, IScrollBarContainer, IDockableBarMouse, IHitTest, IHighlightSource, IGridHost
 	{
 		/// <summary>

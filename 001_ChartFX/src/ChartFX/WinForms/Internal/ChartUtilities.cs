@@ -78,6 +78,14 @@ namespace ChartFX.WinForms.Internal
 			return Color.FromName(text);
 		}
 
+		/// <summary>Reads a date in the given pattern and culture; an empty pattern takes any date the culture reads.</summary>
+		public static bool TryParseDateTime(string text, string format, CultureInfo culture, out DateTime date)
+		{
+			if (IsNullOrEmpty(format))
+				return DateTime.TryParse(text, culture, DateTimeStyles.None, out date);
+			return DateTime.TryParseExact(text, format, culture, DateTimeStyles.None, out date);
+		}
+
 		/// <summary>A point written as "X,Y".</summary>
 		public static Point ParsePoint(string text)
 		{

@@ -19,9 +19,6 @@ namespace ChartFX.WinForms.Internal
         {
         }
     }
-    public class AdornmentInfo
-    {
-    }
     public enum AdornmentItem
     {
         None = 0,
@@ -93,9 +90,6 @@ namespace ChartFX.WinForms.Internal
         RaisedOuter = 0x40,
         SunkenOuter = 0x80,
     }
-    public class CommandsEventArgs
-    {
-    }
     [System.Flags]
     public enum DrawItemCmdState
     {
@@ -104,10 +98,6 @@ namespace ChartFX.WinForms.Internal
         Disabled = 0x4,
         Selected = 0x8,
         Toolbar = 0x10,
-    }
-    public class DrawText
-    {
-        // statics: DrawString, RichTextToPlainText
     }
     public enum ElementColor
     {
@@ -151,34 +141,26 @@ namespace ChartFX.WinForms.Internal
         NoShadow = 0x8,
         PieHole = 0x10,
     }
-    public interface IUIObjPaint : IUIObject
+    public partial interface IUIObjPaint : IUIObject
     {
         void GetPaintLocation(out object control, out Rectangle rect);
     }
-    public interface IUIObject : IHitTestElement
+    public partial interface IUIObject : IHitTestElement
     {
         int GetCommandMenu();
-        void OnCommandEvent(object sender, CommandsEventArgs e, ref bool handled);
         object GetValue(UIValue value);
         bool MouseTrack(int x, int y);
         String GetString(UIString value);
     }
-    public interface IUIObjectTrack : IUIObject
+    public partial interface IUIObjectTrack : IUIObject
     {
         UITrackDirection BeginMouseTrack(int x, int y);
         void MouseTracking(int x, int y);
         void EndMouseTrack(int x, int y);
     }
-    public interface IUIPaint
+    public partial interface IUIPaint
     {
-        void PaintImage(IGraphicsEx graphics, int imageId, HiliteFlags highlightFlags, CommandStates state, ref Rectangle bounds, ref CommandPaint data);
         Size CalcSize(int padding);
-    }
-    public class MeasureItemCmdEventArgs
-    {
-    }
-    public class MinMaxConverter
-    {
     }
     [System.Flags]
     public enum PaintBar
@@ -213,31 +195,6 @@ namespace ChartFX.WinForms.Internal
         Transparent = 0x8000000,
         UseOldDisplayRectangle = 0x10000000,
     }
-    public class PaintInfo
-    {
-    }
-    public class PaintMarkBase
-    {
-    }
-    public class PaintMarkerEventArgs
-    {
-    }
-    public class RECT
-    {
-    }
-    public class RenderItemCmdEventArgs
-    {
-    }
-    public class ResourceState
-    {
-    }
-    public class ScaleInfoBase
-    {
-        // statics: LogicalToScreen, ScreenDpi
-    }
-    public class TypedDescriptor
-    {
-    }
     public enum UIString
     {
         Id = 0,
@@ -268,11 +225,6 @@ namespace ChartFX.WinForms.Internal
         TextColor = 7,
         URL = 8,
     }
-    public delegate void CommandEventHandler(object sender, CommandsEventArgs e);
-    public delegate void DrawItemCmdEventHandler(object sender, DrawItemCmdEventArgs e);
-    public delegate void MeasureItemCmdEventHandler(object sender, MeasureItemCmdEventArgs e);
-    public delegate void PaintMarkerEventHandler(object sender, PaintMarkerEventArgs e);
-    public delegate void RenderItemCmdEventHandler(object sender, RenderItemCmdEventArgs e);
     [System.Flags]
     public enum AdornmentFlags
     {
@@ -448,48 +400,71 @@ namespace ChartFX.WinForms.Internal
     public enum LicenseFlags : long
     {
         None = 0,
-        aa = 0x1,
-        ae = 0x2,
-        al = 0x4,
-        am = 0x8,
-        an = 0x10,
-        CallerCheck = 0x20,
-        CallerLicense = 0x40,
-        CallerMismatch = 0x80,
-        DataMismatch = 0x100,
-        DesignMode = 0x200,
-        Evaluation = 0x400,
-        HasComment = 0x800,
-        HasCompany = 0x1000,
-        HasEdition = 0x2000,
-        HasEmail = 0x4000,
-        HasExpiredMessage = 0x8000,
-        HasExtra = 0x10000,
-        HasGraceDays = 0x20000,
-        HasLicensee = 0x40000,
-        HasLicenseType = 0x80000,
-        HasMaxUsers = 0x100000,
-        HasMessage = 0x200000,
-        HasProductInfo = 0x400000,
-        HasScope = 0x800000,
-        HasSerialNumber = 0x1000000,
-        HasStatusOverride = 0x2000000,
-        HasTrialDays = 0x4000000,
-        HasVersion = 0x8000000,
-        InvalidEncoding = 0x10000000,
-        MachineLocked = 0x20000000,
-        s = 0x40000000,
+        aa = 0x1L,
+        ae = 0x2L,
+        al = 0x4L,
+        am = 0x8L,
+        an = 0x10L,
+        CallerCheck = 0x20L,
+        CallerLicense = 0x40L,
+        CallerMismatch = 0x80L,
+        DataMismatch = 0x100L,
+        DesignMode = 0x200L,
+        Evaluation = 0x400L,
+        HasComment = 0x800L,
+        HasCompany = 0x1000L,
+        HasEdition = 0x2000L,
+        HasEmail = 0x4000L,
+        HasExpiredMessage = 0x8000L,
+        HasExtra = 0x10000L,
+        HasGraceDays = 0x20000L,
+        HasLicensee = 0x40000L,
+        HasLicenseType = 0x80000L,
+        HasMaxUsers = 0x100000L,
+        HasMessage = 0x200000L,
+        HasProductInfo = 0x400000L,
+        HasScope = 0x800000L,
+        HasSerialNumber = 0x1000000L,
+        HasStatusOverride = 0x2000000L,
+        HasTrialDays = 0x4000000L,
+        HasVersion = 0x8000000L,
+        InvalidEncoding = 0x10000000L,
+        MachineLocked = 0x20000000L,
+        s = 0x40000000L,
         Sha1Missing = 0x80000000L,
         SignatureMissing = 0x100000000L,
-        t = 0x200000000L,
-        TimeLimited = 0x400000000L,
-        u = 0x800000000L,
-        Upgrade = 0x1000000000L,
-        Valid = 0x2000000000L,
-        VerificationFailure = 0x4000000000L,
-        Verified = 0x8000000000L,
-        y = 0x10000000000L,
-        z = 0x20000000000L,
+        TimeLimited = 0x200000000L,
+        Upgrade = 0x400000000L,
+        Valid = 0x800000000L,
+        VerificationFailure = 0x1000000000L,
+        Verified = 0x2000000000L,
+        y = 0x4000000000L,
+        z = 0x8000000000L,
+        // The short names are the same flags as the licence code reads and writes them.
+        a = TimeLimited,
+        b = HasSerialNumber,
+        c = HasTrialDays,
+        d = HasVersion,
+        e = HasLicensee,
+        f = HasCompany,
+        g = HasExtra,
+        h = HasComment,
+        i = HasEdition,
+        j = HasMaxUsers,
+        k = HasGraceDays,
+        l = MachineLocked,
+        m = HasLicenseType,
+        n = HasEmail,
+        o = HasScope,
+        p = HasMessage,
+        q = HasExpiredMessage,
+        r = HasProductInfo,
+        t = Evaluation,
+        u = HasStatusOverride,
+        v = Upgrade,
+        w = Valid,
+        x = Verified,
+        ao = CallerMismatch,
     }
     [System.Flags]
     public enum MultiFlag : long
@@ -571,6 +546,18 @@ namespace ChartFX.WinForms.Internal
         StackedDefault = 0x200000000L,
         UseIniValues = 0x400000000L,
         XY = 0x800000000L,
+    }
+    public enum GalleryAttribute
+    {
+        DesignObject = 0,
+        DesignString = 1,
+        DynamicSeries = 2,
+        DynamicSeriesOnMainGallery = 3,
+        Highlight = 4,
+        InfoString = 5,
+        NumSeriesPaint = 6,
+        NumTypes = 7,
+        Reset = 8,
     }
     [System.Flags]
     public enum Outside
@@ -828,7 +815,7 @@ namespace ChartFX.WinForms.Internal
         NoImages = 0x10,
         Vertical = 0x20,
     }
-    public interface IAdornment : IDisposable
+    public partial interface IAdornment : IDisposable
     {
         void RecalcLayout(AdornmentItem item, ref Rectangle rect1, ref Rectangle rect2, int flags);
         void GetInternalOffset(IAdornment adornment, DockArea dockArea, out int x, out int y);
@@ -836,25 +823,23 @@ namespace ChartFX.WinForms.Internal
         IAdornmentHost Host { get; set; }
         Color Color { get; set; }
         void Draw(Graphics graphics, Rectangle rect, Color color);
-        AdornmentFlags Draw(AdornmentItem item, IGraphicsEx graphics, ref Rectangle rect, ref AdornmentInfo info, ref PaintInfo paintInfo);
     }
-    public interface IAdornmentHost : IAmbientDisplay
+    public partial interface IAdornmentHost : IAmbientDisplay
     {
         object GetElementInfo(IGraphicsEx g, AdornmentElement e);
         void SetElementInfo(AdornmentElement e, object value);
         void DrawElement(IGraphicsEx g, AdornmentElement e, ref Rectangle screenRect);
-        void PaintBackground(ref PaintInfo pi, ref Rectangle rect, DockBorder Borders);
         IFrameAmbient FrameAmbient { get; }
         void OnAdornmentDirty(bool dirtyLayout, bool dirtyTexture);
         void RecalcLayout(bool even);
     }
-    public interface IAmbient
+    public partial interface IAmbient
     {
         CultureInfo Culture { get; }
         void Repaint(RepaintFlags flags);
         void SetFocus();
     }
-    public interface IAmbientDisplay
+    public partial interface IAmbientDisplay
     {
         Font AmbientFont { get; }
         void Repaint();
@@ -863,39 +848,34 @@ namespace ChartFX.WinForms.Internal
         void ShowContextMenu(Point location, IUIObject component, bool fromKeyboard);
         void RecalcLayout();
     }
-    public interface IAssignDataProvider
+    public partial interface IAssignDataProvider
     {
         IDataProvider DataProvider { set; }
     }
-    public interface IAttributeCollection
+    public partial interface IAttributeCollection
     {
     }
-    public interface IBackgroundAdornment
+    public partial interface IBackgroundAdornment
     {
     }
-    public interface IBorderPainter
+    public partial interface IBorderPainter
     {
     }
-    public interface IChartCompatible
+    public partial interface IChartCompatible
     {
-        void OnMouseDown(HitTestEventArgs evtargs);
-        void OnMouseUp(HitTestEventArgs evtargs);
-        void OnMouseMove(HitTestEventArgs evtargs);
-        void OnMouseClick(HitTestEventArgs evtargs);
-        void OnMouseDoubleClick(HitTestEventArgs evtargs);
     }
-    public interface ICollectionEditable
+    public partial interface ICollectionEditable
     {
         void EndEdit();
     }
-    public interface ICollectionMember
+    public partial interface ICollectionMember
     {
         void SetParent(IAttributeCollection _conditionalAttributesParent);
     }
-    public interface ICommand
+    public partial interface ICommand
     {
     }
-    public interface ICommandCollection
+    public partial interface ICommandCollection
     {
         ICommandPaint Painter { get; set; }
         bool DelayedInit(bool force);
@@ -904,48 +884,35 @@ namespace ChartFX.WinForms.Internal
         void Remove(int commandId);
         ILinkHost LinkHost { get; }
         int GetCommandIndexFromID(int id);
-        Command GetCommandFromIndex(int cmdIndex);
         int ProcessPush(object detachableObject, int index, ICommand cmd, out int tag);
         bool PushCommand(object detachableObject, int index, ICommand cmd, bool multiLevelPopup, IUIObject uiObject);
-        void PushCommand(object detachableObject, int index, ICommand cmd, Point screen, CommandEventHandler handler, CommandMenuFlags flags);
-        void ShowCommandMenu(ICommand cmd, int index, object detachableObject, Point screen, CommandEventHandler handler, CommandMenuFlags flags, IUIObject uiObject);
         int ReserveCommands(int commandCount);
         void ResetReserved();
         bool IgnoreDirty { get; set; }
-        void OnCommandEvent(CommandsEventArgs e);
         void OnCommandChange(object sender, int position, int commandID, int oldIndex, int oldID);
         void OnDrawItem(Graphics graphics, Font font, int commandId, int tag, int left, int top, int width, int height, DrawItemCmdState state, int cx);
-        void OnMeasureItem(MeasureItemCmdEventArgs e);
-        void OnRederItem(RenderItemCmdEventArgs e);
         Image LoadImage(string fileName);
         bool IsReserved(int cmdID);
         bool Interactive { get; set; }
         int GetGroupHead(ICommand cmd, out int fold);
-        event CommandEventHandler CommandEvent;
-        event CommandEventHandler CommandChange;
-        event DrawItemCmdEventHandler DrawItem;
-        event MeasureItemCmdEventHandler MeasureItem;
-        event RenderItemCmdEventHandler RenderItem;
     }
-    public interface ICommandPaint
+    public partial interface ICommandPaint
     {
         Font Font { get; set; }
         CommandPaintStyle Style { get; set; }
     }
-    public interface ICommandUI
+    public partial interface ICommandUI
     {
-        void ShowMenu(object hwndOwner, Point p, ICommandCollection commands, ICommand command, CommandEventHandler commandHandler, CommandMenuFlags commandMenuFlags, CommandEventHandler commandHandlerExt, IUIObject uiObject);
         Font MenuFont { get; }
         Size MenuCheckSize { get; }
         bool IsClient { get; }
     }
-    public interface IConditionHost
+    public partial interface IConditionHost
     {
         void Invalidate();
     }
-    public interface IContainerX : ILinkHost
+    public partial interface IContainerX : ILinkHost
     {
-        AttributesBase GetAttributesBase(int series, int point, object item);
         LicenseTypes CheckExtension(string feature, out string error);
         string [] PaletteNames { get; set; }
         void SetDirty();
@@ -955,9 +922,8 @@ namespace ChartFX.WinForms.Internal
         void Invalidate(Rectangle rect);
         object Window { get; }
     }
-    public interface IData
+    public partial interface IData
     {
-        SeriesAttributesCollection GetSeriesAttributes();
         ILabelCollection GetValuesLegend(bool forceAlloc);
         int GetPointIndex(int point);
         int GetPointIndexFromOffset(int point);
@@ -970,21 +936,21 @@ namespace ChartFX.WinForms.Internal
         int RealTimeLabelOffset { get; }
         int RealTimeHeadPosition { get; }
     }
-    public interface IDataAmbient : IAmbient
+    public partial interface IDataAmbient : IAmbient
     {
         void InvalidatePoint(int nSeries, GalleryProp prop, bool nEverything, bool bEntireUpdate, int iPoint);
         void ScrollPlotArea(int areaOffset, bool bHorizontal, bool bProcessScrollHorizontal);
         PropertyDescriptorCollection CurrentDataSourceColumns { get; }
         PropertyDescriptorCollection GetDataSourceColumns(object dataSource);
     }
-    public interface IDataArrayEx : IDataArray
+    public partial interface IDataArrayEx : IDataArray
     {
         void ReorderSeries(int[] colorOrder);
         void RemoveSeries(int series);
         IDataEx Data { get; set; }
         void ShiftData(int pointCount);
     }
-    public interface IDataEx : IData
+    public partial interface IDataEx : IData
     {
         int Points { get; }
         void AdjustSize(IDataArrayEx array, int series, int point);
@@ -994,20 +960,18 @@ namespace ChartFX.WinForms.Internal
         void ShiftData(int offset);
         IDataEx CompactedData { get; }
     }
-    public interface IDataProvider
+    public partial interface IDataProvider
     {
+        event DataChangedEventHandler DataChanged;
         PropertyDescriptorCollection GetItemProperties();
         object Current { get; }
         int Position { get; set; }
         int Count { get; }
         bool MoveNext();
         DataProviderFlags Flags { get; }
-        event DataChangedEventHandler DataChanged;
     }
-    public interface IDataProviderEx : IDataProvider
+    public partial interface IDataProviderEx : IDataProvider
     {
-        object GetDataSource(Chart chart);
-        FieldMapCollection TransformFieldMap(FieldMapCollection fieldMap);
         PropertyDescriptorCollection PostColumnItems();
         bool DynamicSeriesIndex { get; }
         IDataProvider DataProvider { get; }
@@ -1017,17 +981,14 @@ namespace ChartFX.WinForms.Internal
         int Series { get; set; }
         int Points { get; set; }
     }
-    public interface IDataReader
+    public partial interface IDataReader
     {
     }
-    public interface IDataSheetAware
+    public partial interface IDataSheetAware
     {
-        void a(DataSheet A_0);
     }
-    public interface IDockableBar : IHitTest
+    public partial interface IDockableBar : IHitTest
     {
-        void RecalcLayout(BarLayoutEventArgs e);
-        bool Paint(PaintBar paintBar, ref PaintInfo paintInfo);
         bool PaintTest(PaintBar paintBar);
         int BarEvent(BarEvent x, object param);
         object Control { get; }
@@ -1035,7 +996,7 @@ namespace ChartFX.WinForms.Internal
         int ExternalGap { get; }
         IFrame Frame { get; }
     }
-    public interface IDockableBarMouse
+    public partial interface IDockableBarMouse
     {
         bool OnMouseDown(MouseEventArgs e);
         bool OnMouseMove(MouseEventArgs e);
@@ -1045,33 +1006,32 @@ namespace ChartFX.WinForms.Internal
         void OnMouseHover();
         void OnCancel();
     }
-    public interface IDualData
+    public partial interface IDualData
     {
     }
-    public interface IEngine3D
+    public partial interface IEngine3D
     {
         int AngleX { get; }
         int AngleY { get; }
         bool Rotated { get; }
         Shadow Shadow { get; }
     }
-    public interface IExtensionX
+    public partial interface IExtensionX
     {
     }
-    public interface IFrame
+    public partial interface IFrame
     {
     }
-    public interface IFrameAmbient : IAmbientDisplay
+    public partial interface IFrameAmbient : IAmbientDisplay
     {
         void UpdateMargin(RepaintFlags flags);
         void GetMargins(ref Size headSize, ref Size tailSize);
         bool IsSerializing { get; }
     }
-    public interface IFrameClient
+    public partial interface IFrameClient
     {
-        void LayoutClient(BarLayoutEventArgs evtArgs, LayoutClientState state);
     }
-    public interface IGalleryDesign
+    public partial interface IGalleryDesign
     {
         void GetRandomData(double[] yValues, Random rnd, int points, int seriesIndex, int pointIndex, int totalSeries);
         void SetRange(double minY, double maxY);
@@ -1079,31 +1039,27 @@ namespace ChartFX.WinForms.Internal
         int DesiredPoints { get; }
         string GetLabel(int index);
     }
-    public interface IGalleryType
+    public partial interface IGalleryType
     {
         void Reset();
         int GetNumSeries(int depth);
         GalleryProp GetProperties(int depth);
-        object GetAttr(int depth, GalleryAttribute attr, object o, PaintMarkBase paint);
-        void Paint(int depth, PaintMarkBase paint, out int nSeriesPainted, out int nPointsPainted);
     }
-    public interface IGalleryTypeEx
+    public partial interface IGalleryTypeEx
     {
     }
-    public interface IGalleryTypeHitTest
-    {
-        bool HitTest(int nGallery, PaintMarkBase ms, int x, int y, out IUIObject obj);
-    }
-    public interface IGraphicsEx
+    public partial interface IGalleryTypeHitTest
     {
     }
-    public interface IGridHost
+    public partial interface IGraphicsEx
+    {
+    }
+    public partial interface IGridHost
     {
         void a(object sender, HighlightEventArgs e);
     }
-    public interface IHighlightManager
+    public partial interface IHighlightManager
     {
-        void ApplyHighlight(AttributesBase attrib);
         void HighlightItem(object item, HighlightEventArgs ea);
         void OnMouseMove(int x, int y, IHighlightSource source);
         void OnMouseHover(object sender, IHighlightSource source);
@@ -1121,23 +1077,22 @@ namespace ChartFX.WinForms.Internal
         void ShowHighlightedObject(IHitTestElement hitTestElement, MouseButtons mb);
         void ClearHighlight(object sender);
     }
-    public interface IHighlightResolver
+    public partial interface IHighlightResolver
     {
         bool OnKey(bool down, KeyEventArgs e);
-        HighlightingEventArgs GetHighlightingEventArgs();
         HighlightState GetState(HighlightType itemType, object item);
         Highlightable CanHighlight(HighlightType itemType, object item);
     }
-    public interface IHitTest
+    public partial interface IHitTest
     {
         IHitTestElement HitTest(int x, int y);
     }
-    public interface IHitTestElement
+    public partial interface IHitTestElement
     {
         HitType HitType { get; }
         object ContextData { get; }
     }
-    public interface ILabelCollection
+    public partial interface ILabelCollection
     {
         void Clear();
         string this[int index] { get; set; }
@@ -1145,27 +1100,21 @@ namespace ChartFX.WinForms.Internal
         int Count { get; }
         bool IsEmpty { get; }
     }
-    public interface ILegendBoxItem
+    public partial interface ILegendBoxItem
     {
     }
-    public interface ILegendItem
+    public partial interface ILegendItem
     {
-        PointAttributes Attributes { get; }
     }
-    public interface ILegendItemCollection
+    public partial interface ILegendItemCollection
     {
-        bool GetHighlightArgs(Chart sender, int point, HighlightEventArgs args);
         bool ShowInLegend { get; }
         int CountVisible();
         bool HasKeyLegends { get; }
-        bool DrawLine(PaintMarkBase markInfo);
-        void BeforeLoop(PaintMarkBase markInfo, bool paintValues, bool assignedX, ref bool bInvertedSeries);
-        void AfterLoop(PaintMarkBase markInfo);
-        bool NextItem(PaintMarkBase markInfo, bool canAssignByX, out string stringSeriesLabel, out string stringPointLabel, out ILegendBoxItem legend, out int currentPoint);
         Size GetTextExtent(IGraphicsEx g, Font font, out bool canBreak, out Size xExtent);
         ILabelCollection Labels { get; }
     }
-    public interface ILicense
+    public partial interface ILicense
     {
         string Extra { get; }
         bool Trial { get; }
@@ -1174,20 +1123,20 @@ namespace ChartFX.WinForms.Internal
         string Message { get; }
         int DaysRemaining { get; }
     }
-    public interface ILicenseKeySource
+    public partial interface ILicenseKeySource
     {
         string GetLicense(Type type, string caller, ref LicenseFlags reason);
     }
-    public interface ILink
+    public partial interface ILink
     {
     }
-    public interface ILinkHost
+    public partial interface ILinkHost
     {
         string ResolveUrl(string relativeUrl);
         string GetCrossPostUrl(string argument, string postUrl);
         string GetPostBackUrl(string point, bool useCookies);
     }
-    public interface IListPersist
+    public partial interface IListPersist
     {
         int GetIndexes(out string[] indexesNames);
         void SetItem(int[] indexes, object item);
@@ -1195,15 +1144,15 @@ namespace ChartFX.WinForms.Internal
         object ItemFromIndex(int[] indexes);
         void Clear();
     }
-    public interface IPaintDCHost
+    public partial interface IPaintDCHost
     {
         IUIObject BuildUIObject(object item);
     }
-    public interface IPainter
+    public partial interface IPainter
     {
         void Paint(IGraphicsEx gfx, Rectangle rectangle);
     }
-    public interface IPersistBase : IDisposable
+    public partial interface IPersistBase : IDisposable
     {
         bool Start(object obj, string url, PersFlags flags);
         bool Serialize(string url, ref bool val, bool defaultVal);
@@ -1227,31 +1176,29 @@ namespace ChartFX.WinForms.Internal
         CultureInfo Culture { get; set; }
         EventHandler CreateObjectDelegate { get; set; }
     }
-    public interface IPersistable
+    public partial interface IPersistable
     {
         void Serialize(bool loading, IPersistBase ps);
     }
-    internal interface IPropertyPageProvider : IUIObject
+    internal partial interface IPropertyPageProvider : IUIObject
     {
-        OptionsPage[] a(ChartFX.WinForms.Internal.UI.OptionsDialog ptc);
     }
-    public interface IRequiresAmbient
+    public partial interface IRequiresAmbient
     {
         void SetAmbient(IAmbient ambient);
     }
-    public interface IRequiresFrameAmbient
+    public partial interface IRequiresFrameAmbient
     {
         void SetAmbient(IFrameAmbient frameAmbient);
     }
-    public interface IRequiresIndex
+    public partial interface IRequiresIndex
     {
         void SetIndex(int index);
     }
-    public interface IScrollBarContainer
+    public partial interface IScrollBarContainer
     {
-        void UpdateScrollPosition(EmbeddedScrollBar scrollBar);
     }
-    public interface IToolBar
+    public partial interface IToolBar
     {
         void Init(int[] indexList);
         bool HasItems { get; }
@@ -1259,7 +1206,7 @@ namespace ChartFX.WinForms.Internal
         bool Dirty { get; set; }
         ICollection Items { get; }
     }
-    public interface IToolTipProvider
+    public partial interface IToolTipProvider
     {
         bool IsOnMe();
         string GetHelpTopic(Point tp);

@@ -9,13 +9,11 @@ using ChartFX.WinForms.Internal.Highlight;
 
 namespace ChartFX.WinForms.Internal.Highlight
 {
-    public interface IHighlightObject
+    public partial interface IHighlightObject
     {
-        bool IsHighlight(Chart chart, object obj, HighlightEventArgs e);
     }
-    public interface IHighlightSource
+    public partial interface IHighlightSource
     {
-        bool IsHighlight(Chart chart, Point point, HighlightEventArgs args);
         void ResetMouse();
     }
 }

@@ -1,0 +1,4 @@
+using System.Runtime.CompilerServices;
+
+// The gauge's licence rules are tested from their own assembly.
+[assembly: InternalsVisibleTo("ChartFX.Tests")]

@@ -1,0 +1,55 @@
+// The gauge's interfaces (Interfaces.cs) name these types of the gauge core in their signatures.
+// The core that gives them members is not among the gauge's sources; each stands here with only
+// what its users in the build use, which so far is the name alone.
+using System;
+
+internal sealed class BindableMember { }
+internal sealed class BindingReference { }
+internal sealed class ClipContext { }
+internal sealed class ClipSource { }
+internal class ContainerNode { }
+internal class ElementBase { }
+internal sealed class FillSettings { }
+internal sealed class GaugeCache { }
+internal sealed class LayoutItem { }
+internal sealed class NodeInfo { }
+internal sealed class StrokeSettings { }
+internal struct Offset { }
+internal enum FillParts { }
+internal static class MarkerShapes
+{
+    internal enum Shape { }
+}
+internal enum Orientation2 { }
+internal enum RectangleStyle { }
+internal enum RenderLayer { }
+internal enum ResourceCategory { }
+internal enum ResourceScope { }
+
+namespace ChartFX.WinForms.Gauge
+{
+    internal enum CharacterSets { }
+    internal sealed class GaugeFont { }
+    internal sealed class BarBorder { }
+    internal sealed class RadialScale { }
+    internal enum StripFillType { }
+}
+
+namespace ChartFX.WinForms.Gauge.VectorialEngine
+{
+    internal enum AdobeBlendingMode { }
+    internal enum MaskTypes { }
+}
+
+namespace ChartFX.WinForms.Gauge.Customization
+{
+    internal enum Orientation { }
+    internal enum FillerCoverage { }
+    internal interface IMetaDataBorder { }
+}
+
+namespace ChartFX.WinForms.Gauge.Primitives
+{
+    internal interface IColorable { }
+    internal interface ILabeledElement { }
+}

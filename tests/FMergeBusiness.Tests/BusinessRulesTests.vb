@@ -1,0 +1,119 @@
+Imports System.IO
+Imports Excel = Microsoft.Office.Interop.Excel
+
+Public Class BusinessRulesTests
+
+    Private Shared Function NewFolder() As String
+        Dim sFolder As String = Path.Combine(Path.GetTempPath(), "FMergeBusinessTests_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sFolder)
+        Return sFolder
+    End Function
+
+    <Fact>
+    Public Sub StandaloneSettingsFileGivesLocalDatabaseConnection()
+        Dim sFolder As String = NewFolder()
+        Dim ds As New DataSet
+        Dim dt As DataTable = ds.Tables.Add("M_FinmergeServer")
+        dt.Columns.Add("IsNetwork", GetType(Boolean))
+        dt.Columns.Add("ServerName")
+        dt.Columns.Add("UserId")
+        dt.Columns.Add("UserPassword")
+        dt.Rows.Add(False, "", "", "")
+        ds.WriteXml(Path.Combine(sFolder, "FMerge_Info.lic"), XmlWriteMode.WriteSchema)
+        clsData.sSQLIntanceName = "SQLEXPRESS"
+
+        Assert.True(clsConnection.gf_LoadLocalConnection(sFolder))
+        Assert.Equal("Data Source=.\SQLEXPRESS;AttachDbFilename=" & sFolder & "\Console.mdf;Integrated Security=True;Connect Timeout=30;User Instance=false", clsConnection.strConnection)
+    End Sub
+
+    <Theory>
+    <InlineData(Nothing, 0.0)>
+    <InlineData("", 0.0)>
+    <InlineData("12.5", 12.5)>
+    <InlineData("not a number", 0.0)>
+    Public Sub EmptyOrUnreadableNumbersCountAsZero(ByVal sValue As String, ByVal dblExpected As Double)
+        Assert.Equal(dblExpected, clsExtended.IsDBNumberNull(sValue))
+        Assert.Equal(0.0, clsExtended.IsDBNumberNull(DBNull.Value))
+    End Sub
+
+    <Fact>
+    Public Sub WholeNumberFormatRoundsAndGroupsThousands()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Assert.Equal("1,235", clsExtended.FormatNumber(1234.5, False))
+        Assert.Equal(0, clsExtended.FormatNumber(DBNull.Value))
+    End Sub
+
+    <Fact>
+    Public Sub DatesAreShownAsDayMonthNameYear()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Assert.Equal("05 Mar 2020", clsExtended.FormatDateStr(New Date(2020, 3, 5)))
+    End Sub
+
+    <Theory>
+    <InlineData("TB_2020_March", True)>
+    <InlineData("TB.2020", False)>
+    <InlineData("TB:2020", False)>
+    Public Sub ExportFileNamesRejectPathCharacters(ByVal sName As String, ByVal blnExpected As Boolean)
+        Assert.Equal(blnExpected, clsExtended.gf_ValidateExportFileName(sName))
+    End Sub
+
+    <Fact>
+    Public Sub ImportNeedsAFileLocation()
+        Dim pclsProcessAssociateTB As New clsWProcessAssociateTB
+        Dim objError As New ErrorProvider
+        Dim txtLocation As New DrateTix.FMerge_TextBox
+
+        Assert.False(pclsProcessAssociateTB.gf_Validate(objError, txtLocation))
+        Assert.Equal("Invalid file.", objError.GetError(txtLocation))
+
+        txtLocation.Text = "C:\Import\TB.xls"
+        Assert.True(pclsProcessAssociateTB.gf_Validate(objError, txtLocation))
+        Assert.Equal("", objError.GetError(txtLocation))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownMessageKeyIsShownAsTheKey()
+        Assert.Equal("[?:NoSuchMessage]", clsError.resourcesError.GetString("NoSuchMessage"))
+    End Sub
+
+    <Fact>
+    Public Sub ExcelExportSavesTheCellsItWasGiven()
+        Dim sFolder As String = NewFolder()
+        Dim sError As String = Nothing
+        Dim worker As New Threading.Thread(
+            Sub()
+                Try
+                    ' The save ends by asking whether to open the file; the question is closed unanswered.
+                    Dim closer As New Timer With {.Interval = 200}
+                    AddHandler closer.Tick, Sub()
+                                                For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                    frm.Close()
+                                                Next
+                                            End Sub
+                    closer.Start()
+                    Dim xlApp As New Excel.Application
+                    Dim xlBook As Excel.Workbook = xlApp.Workbooks.Add()
+                    Dim xlSheet As Excel.Worksheet = xlBook.Sheets(1)
+                    xlSheet.Cells(1, 1) = "Entity"
+                    xlSheet.Cells(2, 1) = "E001"
+                    xlSheet.Cells(2, 2) = 1500.25
+                    Dim processId As IntPtr
+                    Call New clsProfitLoss().gf_SaveExcelFile(xlApp, xlSheet, xlBook, sFolder, "TB_Export", processId)
+                    closer.Stop()
+                Catch ex As Exception
+                    sError = ex.ToString()
+                End Try
+            End Sub)
+        worker.SetApartmentState(Threading.ApartmentState.STA)
+        worker.Start()
+        Assert.True(worker.Join(60000), "the save did not return")
+        Assert.Null(sError)
+
+        Dim xlCheck As Excel.Workbook = New Excel.Application().Workbooks.Open(Path.Combine(sFolder, "TB_Export.xls"))
+        Dim xlSaved As Excel.Worksheet = xlCheck.Sheets(1)
+        Assert.Equal("Entity", xlSaved.Cells(1, 1).Value)
+        Assert.Equal("E001", xlSaved.Cells(2, 1).Value)
+        Assert.Equal(1500.25, xlSaved.Cells(2, 2).Value)
+    End Sub
+
+End Class
