@@ -8,27 +8,28 @@ internal sealed class BindingReference { }
 internal sealed class ClipContext { }
 internal sealed class ClipSource { }
 internal class ContainerNode { }
-internal class ElementBase { }
+internal abstract class ElementBase
+{
+    protected abstract void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics);
+
+    /// <summary>Frees what the element holds for drawing; an element holding nothing has nothing to free.</summary>
+    public virtual void Release()
+    {
+    }
+}
 internal sealed class FillSettings { }
 internal sealed class GaugeCache { }
 internal sealed class LayoutItem { }
 internal sealed class NodeInfo { }
 internal sealed class StrokeSettings { }
 internal struct Offset { }
-internal enum FillParts { }
 internal static class MarkerShapes
 {
     internal enum Shape { }
 }
-internal enum Orientation2 { }
-internal enum RectangleStyle { }
-internal enum RenderLayer { }
-internal enum ResourceCategory { }
-internal enum ResourceScope { }
 
 namespace ChartFX.WinForms.Gauge
 {
-    internal enum CharacterSets { }
     internal sealed class GaugeFont { }
     internal sealed class BarBorder { }
     internal sealed class RadialScale { }

@@ -139,10 +139,9 @@ internal interface IViewTransform : IDisposable
 internal interface ILicenseKeyReader
 {
     /// <summary>
-    /// Features is passed by ref so the reader can return the enabled feature bits along with the
-    /// key text.
+    /// The licence flags are passed by ref so the reader can say why it found no key.
     /// </summary>
-    string ReadKey(Type type, string key, ref LicenseFeatures features);
+    string ReadKey(Type type, string key, ref iy features);
 }
 
 /// <summary>
@@ -287,7 +286,7 @@ internal interface IPathFillStyle : IFillStyle, ChartFX.WinForms.Internal.IPersi
 /// </summary>
 internal interface IOverlay : IDisposable
 {
-    bool IsEmpty { get; }
+    bool IsEmpty();
     Rectangle Bounds();
     void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics);
     void AddPath(ContainerNode node, GraphicsPath path, Matrix matrix);

@@ -55,6 +55,9 @@ Public MustInherit Class clsData
     ''' </summary>
     Public Shared iServerStandalone As Integer
 
+    ' Zero, as screens compare counts and start loops with it.
+    Public Const gc_iZero As Integer = 0
+
     ''' <summary>
     ''' Dirty makes the prompt functions show their dialog. Clean skips the dialog, and they return
     ''' DialogResult.None. Callers should act only on an explicit Yes or OK.
@@ -76,6 +79,8 @@ Public MustInherit Class clsData
     Enum FormInitialize
         InitializeStart
         InitializeEnd
+        ' The other names screens give these two states.
+        No = InitializeStart : [False] = InitializeStart : Yes = InitializeEnd : [True] = InitializeEnd
     End Enum
 
     ''' <summary>
@@ -1106,7 +1111,7 @@ Public MustInherit Class clsData
 #End Region
 
 #Region "Allow User To Access"
-    Shared Function gf_ValidateAllowViewForm(ByRef sCode As String, ByRef sGroupId As String, ByRef bIsReport As Boolean) As Boolean
+    Shared Function gf_ValidateAllowViewForm(ByRef sCode As String, ByRef sGroupId As String, Optional ByRef bIsReport As Boolean = False) As Boolean
         Try
             gf_ValidateAllowViewForm = True
 

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Application-wide state shared by all forms and business classes.
 ''' </summary>
-Module globalModule
+Public Module globalModule
     ''' <summary>
     ''' gf_ApplicationMain replaces this instance.
     ''' </summary>

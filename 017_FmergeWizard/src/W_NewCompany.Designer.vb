@@ -64,4 +64,12 @@ Partial Class W_NewCompany
     Friend WithEvents grpbRetainEarning As System.Windows.Forms.GroupBox
     Friend WithEvents btnBackRetainEarning As System.Windows.Forms.Button
     Friend WithEvents btnNextRetainEarning As System.Windows.Forms.Button
+
+    'The designer's layout of the wizard pages is not in the project: the form comes up empty.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.Name = "W_NewCompany"
+        Me.Text = "New Company"
+    End Sub
 End Class

@@ -1,7 +1,8 @@
 ' Stands in for Microsoft Excel and its interop assembly (Microsoft.Office.Interop.Excel), which
 ' cannot be had here. A plain workbook model: it keeps the sheets and cells written to it and
 ' saves a workbook as an XML spreadsheet (SpreadsheetML) that Excel opens and that Workbooks.Open
-' reads back. Formatting is accepted and not kept. Only the members the program calls.
+' reads back; other files it opens as tab-separated text. Formatting is accepted and not kept.
+' Only the members the program calls.
 Imports System.Collections
 Imports System.Collections.Generic
 Imports System.IO
@@ -384,7 +385,7 @@ Namespace Microsoft.Office.Interop.Excel
             Try
                 doc.Load(file)
             Catch ex As XmlException
-                Throw New InvalidDataException("'" & file & "' is not a workbook the Excel stand-in can read.", ex)
+                Return LoadText(app, file)
             End Try
             Dim ns As New XmlNamespaceManager(doc.NameTable)
             ns.AddNamespace("ss", "urn:schemas-microsoft-com:office:spreadsheet")
@@ -413,6 +414,29 @@ Namespace Microsoft.Office.Interop.Excel
                                 ws.Cell(r, c) = text
                         End Select
                     Next
+                Next
+            Next
+            Return wb
+        End Function
+
+        ''' <summary>
+        ''' A file that is not an XML spreadsheet (such as a report exported as text) is read as
+        ''' one sheet, a row per line and a cell per tab-separated field.
+        ''' </summary>
+        Private Shared Function LoadText(ByVal app As _Application, ByVal file As String) As Workbook
+            Dim wb As New Workbook(app)
+            wb.SetFullName(IO.Path.GetFullPath(file))
+            Dim ws As _Worksheet = DirectCast(wb.Sheets.Add(), _Worksheet)
+            Dim lines() As String = IO.File.ReadAllLines(file)
+            For r As Integer = 0 To lines.Length - 1
+                Dim fields() As String = lines(r).Split(ControlChars.Tab)
+                For c As Integer = 0 To fields.Length - 1
+                    Dim number As Double
+                    If Double.TryParse(fields(c), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, number) Then
+                        ws.Cell(r + 1, c + 1) = number
+                    Else
+                        ws.Cell(r + 1, c + 1) = fields(c)
+                    End If
                 Next
             Next
             Return wb

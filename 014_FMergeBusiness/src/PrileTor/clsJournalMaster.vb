@@ -3,7 +3,7 @@ Imports DrateTix
 Imports System.Data.SqlClient
 Imports System.Windows.Forms
 
-Namespace Global.PrileTor
+Namespace Global.FMergeBusiness
 ''' <summary>
 ''' Keeps the journal master records of the current company (gCompanyCode). Save and delete each
 ''' write an audit trail row first, and if that insert returns False nothing is sent to the

@@ -1,5 +1,5 @@
 Imports FMergeBusiness
-Namespace Global.PrileTor
+Namespace Global.FMergeBusiness
 
 
     Public Class clsMAdditionalSegmetHeader

@@ -3,7 +3,7 @@ Imports System.Data.SqlClient
 Imports System.Windows.Forms
 Imports DrateTix
 
-Namespace Global.PrileTor
+Namespace Global.FMergeBusiness
 ''' <summary>
 ''' Data layer for choosing which customer-location countries of an entity apply to a COA mapping
 ''' entry. The base overrides are left empty, and the overloads below do the work.

@@ -12,7 +12,6 @@ namespace ChartFX.WinForms
 	public delegate void ChangedByUserEventHandler(object sender, ChangedByUserEventArgs e);
 	public delegate void CommandUIEventHandler(object sender, CommandUIEventArgs e);
 	public delegate void ConditionalAttributesEventHandler(object sender, ConditionalAttributesEventArgs e);
-	public delegate void CustomPaintEventHandler(object sender, CustomPaintEventArgs e);
 	public delegate void GetTipEventHandler(object sender, GetTipEventArgs e);
 	public delegate void HighlightingEventHandler(object sender, HighlightingEventArgs e);
 	public delegate void HitTestEventHandler(object sender, HitTestEventArgs e);

@@ -103,6 +103,8 @@ namespace ChartFX.WinForms
     public enum BorderStyle
     {
         None = 0,
+        Fixed3D = 1,
+        FixedSingle = 2,
     }
     [System.Flags]
     public enum ChartResources
@@ -209,6 +211,9 @@ namespace ChartFX.WinForms
         Disabled = 0x4,
         Hidden = 0x8,
         Selector = 0x10,
+        Modified = 0x20,
+        Pushed = 0x40,
+        Radio = 0x80,
     }
     public enum ContentLayout
     {
@@ -235,13 +240,6 @@ namespace ChartFX.WinForms
         External = 1,
         Flat = 2,
         Internal = 3,
-    }
-    public enum ExplodingMode
-    {
-        None = 0,
-        All = 1,
-        First = 2,
-        Last = 3,
     }
     public enum ExtensionKind
     {
@@ -312,16 +310,6 @@ namespace ChartFX.WinForms
         Text = 4,
         Xml = 5,
     }
-    public enum GradientType
-    {
-        Angled = 0,
-        BackwardDiagonal = 1,
-        Diagonal1 = 2,
-        ForwardDiagonal = 3,
-        Horizontal = 4,
-        Radial = 5,
-        Vertical = 6,
-    }
     public enum HighlightCondition
     {
         None = 0,
@@ -369,6 +357,7 @@ namespace ChartFX.WinForms
         Point = 6,
         Series = 7,
         SeriesPoint = 8,
+        Pane = 9,
     }
     public enum Highlightable
     {
@@ -398,14 +387,6 @@ namespace ChartFX.WinForms
         Rectangle = 17,
         Title = 18,
         Zoom = 19,
-    }
-    public enum ImageBorderType
-    {
-        Arch = 0,
-        Rounded = 1,
-        RoundedShadow = 2,
-        Solid = 3,
-        Type3DExtrusion = 4,
     }
     public enum ImageMode
     {
@@ -486,21 +467,6 @@ namespace ChartFX.WinForms
     {
         None = 0,
         Fixed = 1,
-    }
-    public enum SimpleBorderType
-    {
-        None = 0,
-        Bump = 1,
-        Color = 2,
-        Dark = 3,
-        Etched = 4,
-        Light = 5,
-        Raised = 6,
-        RaisedInner = 7,
-        RaisedOuter = 8,
-        Sunken = 9,
-        SunkenInner = 10,
-        SunkenOuter = 11,
     }
     public enum Stacked
     {
@@ -599,6 +565,7 @@ namespace ChartFX.WinForms
         Transposed = 0x100,
         TwoState = 0x200,
         VirtualList = 0x400,
+        TextOnly = 0x800,
     }
     [System.Flags]
     public enum CustomGridLineStyles

@@ -30,6 +30,9 @@ namespace ChartFX.WinForms.Internal
         FrameworkPoint = 6,
         Whole = 7,
         Window = 8,
+        Chart = 9,
+        Legend = 10,
+        Section = 11,
     }
     public enum AttributeCode
     {
@@ -89,6 +92,7 @@ namespace ChartFX.WinForms.Internal
         RaisedInner = 0x20,
         RaisedOuter = 0x40,
         SunkenOuter = 0x80,
+        SunkenInner = 0x100,
     }
     [System.Flags]
     public enum DrawItemCmdState
@@ -130,6 +134,9 @@ namespace ChartFX.WinForms.Internal
         PointLabel = 26,
         PointLabelText = 27,
         Red = 28,
+        AlertMask = 29,
+        Label = 30,
+        Major = 31,
     }
     [System.Flags]
     public enum Flag3D
@@ -194,6 +201,7 @@ namespace ChartFX.WinForms.Internal
         Text = 0x4000000,
         Transparent = 0x8000000,
         UseOldDisplayRectangle = 0x10000000,
+        Back = 0x20000000,
     }
     public enum UIString
     {
@@ -202,6 +210,11 @@ namespace ChartFX.WinForms.Internal
         Name = 2,
         Path = 3,
         ToolTipText = 4,
+        Caption = 5,
+        Description = 6,
+        HitTest = 7,
+        PlotLocation = 8,
+        ToolTip = 9,
     }
     public enum UITrackDirection
     {
@@ -212,6 +225,8 @@ namespace ChartFX.WinForms.Internal
         MoveHorz = 4,
         MoveVert = 5,
         Vertical = 6,
+        Everything = 7,
+        Split = 8,
     }
     public enum UIValue
     {
@@ -224,6 +239,10 @@ namespace ChartFX.WinForms.Internal
         LinkURI = 6,
         TextColor = 7,
         URL = 8,
+        DataPointIndex = 9,
+        DataSeriesIndex = 10,
+        GetColorAttribute = 11,
+        UriAttribute = 12,
     }
     [System.Flags]
     public enum AdornmentFlags
@@ -241,6 +260,9 @@ namespace ChartFX.WinForms.Internal
         LegendSupported = 0x200,
         Printable = 0x400,
         TicksSupported = 0x800,
+        Checked = 0x1000,
+        ExtRect = 0x2000,
+        ExternalColor = 0x4000,
     }
     [System.Flags]
     public enum AttributesFlags
@@ -260,6 +282,7 @@ namespace ChartFX.WinForms.Internal
     {
         NonLinear = 0x1,
         PointAttr = 0x2,
+        None = 0,
     }
     [System.Flags]
     public enum BarFlags
@@ -546,6 +569,7 @@ namespace ChartFX.WinForms.Internal
         StackedDefault = 0x200000000L,
         UseIniValues = 0x400000000L,
         XY = 0x800000000L,
+        ForcePointLabel = 0x1000000000,
     }
     public enum GalleryAttribute
     {
@@ -567,6 +591,8 @@ namespace ChartFX.WinForms.Internal
         Right = 0x2,
         Up = 0x4,
         Down = 0x8,
+        Horizontal = 0x10,
+        Vertical = 0x20,
     }
     [System.Flags]
     public enum ObjFlags : long
@@ -615,6 +641,12 @@ namespace ChartFX.WinForms.Internal
         StringItems = 0x10000000000L,
         SubObject = 0x20000000000L,
         UseIL = 0x40000000000L,
+        IsCollection = 0x80000000000,
+        PersistValueType = 0x100000000000,
+        RealType = 0x200000000000,
+        Serializable = 0x400000000000,
+        UsingTypeProvider = 0x800000000000,
+        ValueOf = 0x1000000000000,
     }
     [System.Flags]
     public enum PainterFlags
@@ -649,6 +681,8 @@ namespace ChartFX.WinForms.Internal
         BackwardsCompatible = 0x400,
         NoNsConvert = 0x800,
         Merge = 0x1000,
+        AllowNull = 0x2000,
+        AssemblyVersion = 0x4000,
     }
     [System.Flags]
     public enum RandomFlags
@@ -780,14 +814,31 @@ namespace ChartFX.WinForms.Internal
         UpdatePlotData = 109,
         UpdateScales = 110,
         VersionChanged = 111,
+        AllContent = 0x80,
+        AllGraphics = 0x100,
+        Back = 0x200,
+        Border = 0x400,
+        DataServerRetain = 0x800,
+        DesignRepaintSpecial = 0x1000,
+        InviteAttributesChanged = 0x2000,
+        NO_RESIZE = 0x4000,
+        Recalc = 0x8000,
+        ResetGDIP = 0x10000,
+        Scroll = 0x20000,
+        WarpAll = 0x40000,
     }
     [System.Flags]
     public enum SmoothFlags
     {
         None = 0,
-        All = 0x1,
-        Antialiasing = 0x2,
-        TextAntialiasing = 0x4,
+        AntiAlias = 0x1,
+        HighQuality = 0x2,
+        Text = 0x4,
+        // The painter smooths everything with (SmoothFlags)7.
+        All = AntiAlias | HighQuality | Text,
+        Fast = 0x8,
+        Antialiasing = AntiAlias,
+        TextAntialiasing = Text,
     }
     [System.Flags]
     public enum TitleFlags
@@ -1049,9 +1100,6 @@ namespace ChartFX.WinForms.Internal
     {
     }
     public partial interface IGalleryTypeHitTest
-    {
-    }
-    public partial interface IGraphicsEx
     {
     }
     public partial interface IGridHost
