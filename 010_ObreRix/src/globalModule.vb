@@ -7,6 +7,7 @@ Imports FMergeBusiness
 ''' </summary>
 Module globalModule
     Public gclsError As New FMergeBusiness.clsError
+    Public gclsMain As New clsMain
 
     ''' <summary>
     ''' 1 network, 0 standalone; set by the launcher before login.
