@@ -15,7 +15,7 @@ Public Class Rpt_NotesJournal_ErrorTrackV2
     ''' </summary>
     Private blnChkAllEntityToCboEntity As Boolean = False
 
-    Public Sub Rpt_NotesJournal_ErrorTrackV2_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Public Overridable Sub Rpt_NotesJournal_ErrorTrackV2_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 
         ' gs_Save_Rpt_NotesJournal_ErrorTrackV2 stores the control values and gf_SaveDataSet then
         ' persists them, so the order of these two calls matters.
@@ -25,7 +25,7 @@ Public Class Rpt_NotesJournal_ErrorTrackV2
         End If
 
     End Sub
-    Public Sub Rpt_NotesJournal_ErrorTrackV2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Public Overridable Sub Rpt_NotesJournal_ErrorTrackV2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.pclsNotesJournalErrorTrackV2.gf_IntializeForm(Me.lblPeriod, Me.cboPeriod, Me.cboGroup, Me.cboEntity)
 
         ' Fills the period lookup and its label for whichever mode radio is already checked.

@@ -34,7 +34,7 @@ Public Class clsBatchNTFSVariancePost
     ''' refresh one control, as gf_RetrieveRecord does for cboTemplate. chkTemplatePlan must be
     ''' given whenever cboTemplate is, and lblPeriod whenever cboPeriod is.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, ByRef chkTemplatePlan As CheckBox) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, ByRef chkTemplatePlan As CheckBox) As Boolean
 
 
         Try
@@ -197,7 +197,7 @@ Public Class clsBatchNTFSVariancePost
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef chkAllTemplate As CheckBox, ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef txtAggregate As DrateTix.FMerge_TextBox, Optional ByVal sType As String = "Save") As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef chkAllTemplate As CheckBox, ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef txtAggregate As DrateTix.FMerge_TextBox, Optional ByVal sType As String = "Save") As Boolean
         Try
 
             Dim lblnValid As Boolean = True
@@ -277,7 +277,7 @@ Public Class clsBatchNTFSVariancePost
     ''' Saving replaces any batch of this name. The old rows are deleted first, then the main row
     ''' and one detail row per ticked company are inserted.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef strBatchName As String, ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef chkAllTemplate As CheckBox, ByRef chkTemplatePlan As CheckBox, ByRef txtAggregate As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef strBatchName As String, ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef chkAllTemplate As CheckBox, ByRef chkTemplatePlan As CheckBox, ByRef txtAggregate As DrateTix.FMerge_TextBox) As Boolean
         Try
             Dim lTransactionCount, i As Integer
 
@@ -437,7 +437,7 @@ Public Class clsBatchNTFSVariancePost
     ''' Reloads a saved batch into the form. It ticks matching company rows and fills their remarks,
     ''' restores the template settings, and hides rows outside the batch.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry _
                                       , ByRef cboBatch As DrateTix.FMerge_LookUp _
                                       , ByRef cboTemplate As DrateTix.FMerge_LookUp _
                                       , ByRef chkAllTemplate As CheckBox _

@@ -36,7 +36,7 @@ Public Class clsM_NotesExcludeTemplate
     End Function
 #End Region
 
-    Public Function gf_IntializeForm(ByRef dgvExcludeTemplate As DrateTix.FMerge_DataGridView, _
+    Public Overloads Function gf_IntializeForm(ByRef dgvExcludeTemplate As DrateTix.FMerge_DataGridView, _
                                     ByRef chkShowAll As CheckBox) As Boolean
 
         Dim dsExcludeTemplate As New DataSet
@@ -147,7 +147,7 @@ Public Class clsM_NotesExcludeTemplate
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvExcludeTemplate As DrateTix.FMerge_DataGridView, ByRef chkShowAll As CheckBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvExcludeTemplate As DrateTix.FMerge_DataGridView, ByRef chkShowAll As CheckBox) As Boolean
 
         Dim intLopp As Integer
         Dim intCountExclude As Integer
@@ -193,7 +193,7 @@ Public Class clsM_NotesExcludeTemplate
         End Try
     End Function
 
-    Public Function gf_SaveRecord(ByRef dgvExcludeTemplate As DrateTix.FMerge_DataGridView) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvExcludeTemplate As DrateTix.FMerge_DataGridView) As Boolean
 
         Dim prmNoteCode As SqlClient.SqlParameter
         Dim prmExcludeTemplate As SqlClient.SqlParameter

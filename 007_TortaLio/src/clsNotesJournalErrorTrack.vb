@@ -36,7 +36,7 @@ Public Class clsNotesJournalErrorTrack
     Public Overrides Function gf_Validate() As Boolean
         Return False
     End Function
-    Public Function gf_IntializeForm(ByRef lblPeriod As System.Windows.Forms.Label, _
+    Public Overloads Function gf_IntializeForm(ByRef lblPeriod As System.Windows.Forms.Label, _
                                         ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                         ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                         ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
@@ -71,7 +71,7 @@ Public Class clsNotesJournalErrorTrack
 
         End Try
     End Function
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                            ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                            ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                            ByRef cboEntity As DrateTix.FMerge_LookUp, _

@@ -45,7 +45,7 @@ Public Class clsRptBatchNTFSRptStatus
     ''' Sets up each lookup only when its control is passed. lblPeriod is used only together with
     ''' cboPeriod.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef lblPeriod As System.Windows.Forms.Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef lblPeriod As System.Windows.Forms.Label) As Boolean
         Try
             'Initialize lookup
             pgTransactionYearType = FMergeBusiness.clsData.TransactionYearType
@@ -207,7 +207,7 @@ Public Class clsRptBatchNTFSRptStatus
     End Function
 
 
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As String, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As String, _
                                   ByRef txtFileName As DrateTix.FMerge_TextBox, ByRef chkDefaultName As System.Windows.Forms.CheckBox, _
                                   ByRef strBatchName As String, ByRef sFormName As String) As Boolean
         Try
@@ -324,7 +324,7 @@ Public Class clsRptBatchNTFSRptStatus
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox, _
                                 ByRef txtFileName As DrateTix.FMerge_TextBox, ByRef chkDefaultName As System.Windows.Forms.CheckBox, _
                                 ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                 ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef btnBrowse As System.Windows.Forms.Button, Optional ByVal sType As String = "Save") As Boolean
@@ -477,7 +477,7 @@ Public Class clsRptBatchNTFSRptStatus
         End Try
     End Function
 
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As DrateTix.FMerge_TextBox, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As DrateTix.FMerge_TextBox, _
                                       ByRef txtFileName As DrateTix.FMerge_TextBox, ByRef chkDefaultName As System.Windows.Forms.CheckBox, _
                                       ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef chkAll As System.Windows.Forms.CheckBox, _
                                       ByRef chkAllowReimport As System.Windows.Forms.CheckBox, Optional ByRef bBatchValidate As Boolean = False, _
@@ -647,7 +647,7 @@ Public Class clsRptBatchNTFSRptStatus
 
     End Sub
 
-    Public Function gf_IntializeForm(ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sCode As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sCode As String) As Boolean
         Try
             ' The list always starts with "0", so it is never empty. If no row is selected it
             ' stays "0".

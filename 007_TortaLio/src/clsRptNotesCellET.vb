@@ -43,7 +43,7 @@ Public Class clsRptNotesCellET
     ''' Points the group and entity lookups at the current group, fills the period lookup and labels
     ''' it with the transaction year type.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEnntity As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEnntity As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
         Try
             pgTransactionYearType = TransactionYearType
             With cboGroup
@@ -146,7 +146,7 @@ Public Class clsRptNotesCellET
     ''' Checks run in order and stop at the first failure, so only one error icon is shown. Either a
     ''' group or an entity is enough to pass.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             gf_Validate = True

@@ -41,7 +41,7 @@ Public Class clsRptNotesReportListingV2
     ''' Points the group and entity lookups at the current group, then fills both period pickers
     ''' through the private overload.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef lblFromPeriod As Label, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef lblFromPeriod As Label, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
                                      ByRef lblToPeriod As Label, ByRef cboToPeriod As DrateTix.FMerge_LookUp, _
                                      ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
@@ -76,7 +76,7 @@ Public Class clsRptNotesReportListingV2
     ''' Fills one period lookup and labels it with the year type. It is shared by the from and to
     ''' pickers.
     ''' </summary>
-    Private Function gf_IntializeForm(ByRef lblPeriod As Label, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
+    Private Overloads Function gf_IntializeForm(ByRef lblPeriod As Label, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
         Try
             gf_retrieveLookUpPeriod(cboPeriod, "")
             lblPeriod.Text = pgTransactionYearType
@@ -89,7 +89,7 @@ Public Class clsRptNotesReportListingV2
     ''' For the Quarter or Period year type, the picker is set to "1" and its ID is resolved through
     ''' ReturnID. For any other year type the picker is left as it is.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp) As Boolean
         Try
             With cboFromPeriod
                 If pgTransactionYearType = "Quarter" Then
@@ -109,7 +109,7 @@ Public Class clsRptNotesReportListingV2
     ''' Checks run in the order from period, to period, then group or entity, and stop at the first
     ''' failure. An exception also returns False.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboToPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboToPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             gf_Validate = True

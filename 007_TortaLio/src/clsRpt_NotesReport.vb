@@ -75,7 +75,7 @@ Public Class clsRpt_NotesReport
     ''' <param name="chkJournal">Journal</param>
     ''' <returns>boolean</returns>
     ''' <remarks></remarks>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, _
                                     ByRef cboGroup As FMerge_LookUp, _
                                     ByRef cboEntity As FMerge_LookUp, _
                                     ByRef chkJournal As CheckBox, _
@@ -136,7 +136,7 @@ Public Class clsRpt_NotesReport
     ''' <param name="dgObject">datagirdview</param>
     ''' <returns>boolean</returns>
     ''' <remarks></remarks>
-    Public Function gf_IntializeForm(ByRef dgObject As FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgObject As FMerge_DataGridViewEntry) As Boolean
         Dim dt As DataSet
         Try
             Dim intGroupId As New SqlParameter("@GroupCode", SqlDbType.Int)
@@ -197,7 +197,7 @@ Public Class clsRpt_NotesReport
     ''' <param name="cboEntity">entity</param>
     ''' <returns>boolean</returns>
     ''' <remarks></remarks>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                     ByRef cboFromPeriod As FMerge_LookUp, _
                                        ByRef cboGroup As FMerge_LookUp, _
                                        ByRef cboEntity As FMerge_LookUp, _

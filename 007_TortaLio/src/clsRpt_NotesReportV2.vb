@@ -39,7 +39,7 @@ Public Class clsRpt_NotesReportV2
     '-----------------------------------------------------------------------------------------------------
     '-- TC001 :  08/02/2010
     '-----------------------------------------------------------------------------------------------------
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp _
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp _
         , ByRef cboGroup As DrateTix.FMerge_LookUp _
         , ByRef cboEntity As DrateTix.FMerge_LookUp _
         , ByRef lblFromPeriod As Label _
@@ -123,7 +123,7 @@ Public Class clsRpt_NotesReportV2
     ''' Loads the note templates for the group into the grid and adds a tick column for choosing
     ''' one.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgObject As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgObject As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
             Dim strCmd As String
             Dim dsData As DataSet
@@ -185,7 +185,7 @@ Public Class clsRpt_NotesReportV2
     '-----------------------------------------------------------------------------------------------------
     '-- TC001 : 29/12/2009
     '-----------------------------------------------------------------------------------------------------
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider _
                     , ByRef cboFromPeriod As DrateTix.FMerge_LookUp _
                     , ByRef cboGroup As DrateTix.FMerge_LookUp _
                     , ByRef cboEntity As DrateTix.FMerge_LookUp _

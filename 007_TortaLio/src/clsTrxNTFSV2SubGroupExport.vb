@@ -37,7 +37,7 @@ Public Class clsTrxNTFSV2SubGroupExport
 
     End Function
 
-    Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef chkTemplatePlan As CheckBox) As Boolean
+    Overloads Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef chkTemplatePlan As CheckBox) As Boolean
         Try
             pgTransactionYearType = TransactionYearType
 
@@ -59,7 +59,7 @@ Public Class clsTrxNTFSV2SubGroupExport
         End Try
     End Function
 
-    Function gf_IntializeForm(ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef chkTemplatePlan As CheckBox) As Boolean
+    Overloads Function gf_IntializeForm(ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef chkTemplatePlan As CheckBox) As Boolean
         Try
             With cboTemplate
                 .ConnectionString = strConnection
@@ -110,7 +110,7 @@ Public Class clsTrxNTFSV2SubGroupExport
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                 ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, _
                                 ByRef chkDefaultName As CheckBox, ByRef txtFileName As DrateTix.FMerge_TextBox, _
                                 ByRef chkAllTemplate As CheckBox, ByRef cboTemplate As DrateTix.FMerge_LookUp, _
@@ -300,7 +300,7 @@ Public Class clsTrxNTFSV2SubGroupExport
 
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox) As Boolean
         Try
             gf_Validate = True
             ErrorProvider.Clear()

@@ -43,7 +43,7 @@ Public Class clsWBatchNTFSTBData
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboExportOption As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboExportOption As DrateTix.FMerge_LookUp) As Boolean
         Try
             pgTransactionYearType = clsData.TransactionYearType
             If IsNothing(cboEntity) = False Then
@@ -98,7 +98,7 @@ Public Class clsWBatchNTFSTBData
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
         Try
             If dgvSummary.Rows.Count > 0 Then
                 For intRowIndex As Integer = 0 To dgvSummary.Rows.Count - 1
@@ -198,7 +198,7 @@ Public Class clsWBatchNTFSTBData
         End Try
     End Function
 
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As String, ByRef strBatchName As String, ByRef sFormName As String, ByRef cboExportOption As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As String, ByRef strBatchName As String, ByRef sFormName As String, ByRef cboExportOption As DrateTix.FMerge_LookUp) As Boolean
         Try
             Dim paramGroup_Code As New SqlParameter("@GroupCode", SqlDbType.Int)
             Dim paramBatchName As New SqlParameter("@BatchName", SqlDbType.NVarChar, 255)
@@ -291,7 +291,7 @@ Public Class clsWBatchNTFSTBData
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef btnBrowse As Button, ByRef cboExportOption As DrateTix.FMerge_LookUp, Optional ByVal sType As String = "Save") As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef btnBrowse As Button, ByRef cboExportOption As DrateTix.FMerge_LookUp, Optional ByVal sType As String = "Save") As Boolean
         Try
             Dim intCntSelectedRows As Integer
             gf_Validate = True
@@ -359,7 +359,7 @@ Public Class clsWBatchNTFSTBData
     ''' <summary>
     ''' Checks that the folder is not blank, then that it exists, stopping at the first failure.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox) As Boolean
         Try
             gf_Validate = True
             ErrorProvider.Clear()
@@ -416,7 +416,7 @@ Public Class clsWBatchNTFSTBData
     ''' companies saved in the batch. bBatchValidate is set True when the batch is found and False
     ''' otherwise.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef chkAll As CheckBox, ByRef cboExportOption As DrateTix.FMerge_LookUp, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef chkAll As CheckBox, ByRef cboExportOption As DrateTix.FMerge_LookUp, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
         Try
             Dim dtShowAll As DataTable
             Dim dsDatasource As DataSet

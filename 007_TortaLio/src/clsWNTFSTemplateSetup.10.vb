@@ -3,7 +3,7 @@ Imports FMergeBusiness
 Partial Public Class clsWNTFSTemplateSetup
     Inherits clsData
 
-    Public Function gf_RetrieveRecord(ByRef sFin_Notes_Code As String, ByRef dtblNotesCell As DataTable) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef sFin_Notes_Code As String, ByRef dtblNotesCell As DataTable) As Boolean
         Try
             Dim sCriteria As String = ""
             Dim objDs As New DataSet

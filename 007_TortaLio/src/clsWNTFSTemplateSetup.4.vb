@@ -16,7 +16,7 @@ Partial Public Class clsWNTFSTemplateSetup
     ''' Deletes a template and every record linked to it. Returns True only when all steps and the
     ''' audit entry succeed.
     ''' </summary>
-    Public Function gf_DeleteRecord(ByRef sFinNote As String, ByRef sFinNotesDescription As String, _
+    Public Overloads Function gf_DeleteRecord(ByRef sFinNote As String, ByRef sFinNotesDescription As String, _
                                     ByRef sFormName As String) _
               As Boolean
         Dim sSQLStatement As String
@@ -176,7 +176,7 @@ Partial Public Class clsWNTFSTemplateSetup
     ''' stops at the first clash and marks that text box. If a grid row is ticked, that template's
     ''' own record is excluded, so saving it with an unchanged code or name passes.
     ''' </summary>
-    Public Function gf_Validate(ByRef dgListReport As FMerge_DataGridViewEntry, ByRef txtReportCode As FMerge_TextBox, ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef dgListReport As FMerge_DataGridViewEntry, ByRef txtReportCode As FMerge_TextBox, ByRef ErrorProvider As ErrorProvider, _
                                 ByRef txtReportName As FMerge_TextBox) As Boolean
         Dim sSQLStatement As String
         Dim db As DataSet

@@ -389,7 +389,7 @@ Partial Public Class clsWNTFSTemplateSetup
     ''' Scans both grids for unticked rows that dtblNotesCell still references. Returns True when
     ''' there are none or the user answers Yes. Returns False on No, on Cancel, or on any exception.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvSubCategory As FMerge_DataGridViewEntry, ByRef dgvSubTranx As FMerge_DataGridViewEntry, ByRef dtblNotesCell As DataTable) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvSubCategory As FMerge_DataGridViewEntry, ByRef dgvSubTranx As FMerge_DataGridViewEntry, ByRef dtblNotesCell As DataTable) As Boolean
         Dim i As Integer
         Dim bReturnValue As Boolean = True
         Try

@@ -17,7 +17,7 @@ Partial Public Class clsWNTFSTemplateSetup
     ''' stage runs only when the earlier ones pass. An exception goes to the error handler and also
     ''' gives False.
     ''' </summary>
-    Public Function gf_Validate(ByRef dgFormula As FMerge_DataGridViewEntry, ByRef dtblExtra As DataTable, ByRef dtblExtraOther As DataTable, _
+    Public Overloads Function gf_Validate(ByRef dgFormula As FMerge_DataGridViewEntry, ByRef dtblExtra As DataTable, ByRef dtblExtraOther As DataTable, _
                                 ByRef dtblNotesCell As DataTable, ByRef dtblRowOption As DataTable) As Boolean
 
         Dim blnChk As Boolean = True

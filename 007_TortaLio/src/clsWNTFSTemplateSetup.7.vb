@@ -13,7 +13,7 @@ Partial Public Class clsWNTFSTemplateSetup
 
 #Region "Save"
 
-    Public Function gf_SaveRecord(ByRef txtReportCode As DrateTix.FMerge_TextBox, ByRef txtReportName As DrateTix.FMerge_TextBox, ByRef sHeader As String, ByRef sCommentOne As String, ByRef sCommentTwo As String, ByRef dtblSubCategory As DataTable, ByRef dtblSubTranx As DataTable, ByRef dtblNotesCell As DataTable, ByRef dtblExtra As DataTable, ByRef dtblExtraOther As DataTable, ByRef dtblRowOption As DataTable, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef txtReportCode As DrateTix.FMerge_TextBox, ByRef txtReportName As DrateTix.FMerge_TextBox, ByRef sHeader As String, ByRef sCommentOne As String, ByRef sCommentTwo As String, ByRef dtblSubCategory As DataTable, ByRef dtblSubTranx As DataTable, ByRef dtblNotesCell As DataTable, ByRef dtblExtra As DataTable, ByRef dtblExtraOther As DataTable, ByRef dtblRowOption As DataTable, ByRef sFormName As String) As Boolean
         Try
             gf_SaveRecord = True
 

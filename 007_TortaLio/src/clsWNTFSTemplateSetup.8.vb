@@ -462,7 +462,7 @@ Partial Public Class clsWNTFSTemplateSetup
     ''' Ticks the grid's category types that the note uses and reloads dtblSubCategory with the
     ''' note's subcategories. Exceptions are caught here and not passed on.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sFin_Notes_Code As String, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFin_Notes_Code As String, _
                                      ByRef dgvCategoryType As DrateTix.FMerge_DataGridViewEntry, _
                                       ByRef dtblSubCategory As DataTable) As Boolean
         Try

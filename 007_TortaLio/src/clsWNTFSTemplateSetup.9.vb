@@ -10,7 +10,7 @@ Partial Public Class clsWNTFSTemplateSetup
     ''' the columns written below, and the grid must have "Fin_Notes_Section_Code" and "Select"
     ''' columns. Otherwise the row and cell indexers throw.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sFin_Notes_Code As String, ByRef dgvSection As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFin_Notes_Code As String, ByRef dgvSection As DrateTix.FMerge_DataGridViewEntry, _
                           ByRef dtblSubTranx As DataTable, ByRef dtblNotesCell As DataTable, _
                           ByRef dtblRowOption As DataTable, ByRef dtblExtra As DataTable, ByRef dtblExtraOther As DataTable) As Boolean
         Try

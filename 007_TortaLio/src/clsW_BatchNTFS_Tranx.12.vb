@@ -290,7 +290,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
 	''' same financial year as the selected one. Returns 0 when no row exists, and also on error,
 	''' since Nothing becomes 0 for a Decimal.
 	''' </summary>
-	Public Function gf_RetrieveRecord(ByRef sEntity As String, ByRef sFinNote As String, ByRef sFin_Notes_SubTranx_Code As String, ByRef sFin_Notes_SubCategory_Code As String, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Decimal
+	Public Overloads Function gf_RetrieveRecord(ByRef sEntity As String, ByRef sFinNote As String, ByRef sFin_Notes_SubTranx_Code As String, ByRef sFin_Notes_SubCategory_Code As String, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Decimal
 		Try
 			'Get rate from previous period
 			Dim dRate As Decimal

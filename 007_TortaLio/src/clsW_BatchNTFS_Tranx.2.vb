@@ -8,7 +8,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
     ''' <summary>
     ''' To insert record
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                           ByRef txtImportLocation As String, _
                           ByRef strBatchName As String, _
                           ByRef cboTemplate As DrateTix.FMerge_LookUp, _
@@ -193,7 +193,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
     ''' <remarks>
     '''  - Ensure Export Formula is not empty
     ''' </remarks>
-    Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                         ByRef txtImportLocation As DrateTix.FMerge_TextBox, _
                          ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                          ByRef cboBatch As DrateTix.FMerge_LookUp, _
@@ -371,7 +371,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
     End Function
 #End Region
 
-    Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                       ByRef txtImportLocation As DrateTix.FMerge_TextBox) As Boolean
 
         Try
@@ -440,7 +440,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
     ''' <summary>
     ''' Retrieve data
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                         ByRef txtImportLocation As DrateTix.FMerge_TextBox, _
                                         ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                         ByRef cboTemplate As DrateTix.FMerge_LookUp, _

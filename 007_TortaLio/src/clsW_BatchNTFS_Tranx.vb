@@ -56,7 +56,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
     ''' This configures each lookup that is passed in, and skips any given as Nothing. Each list is
     ''' limited to the current GroupId, and errors go to gclsError.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, _
                                      ByRef cboGroup As FMerge_LookUp, _
                                      ByRef cboPeriod As FMerge_LookUp, _
                                      ByRef cboBatch As FMerge_LookUp, _
@@ -214,7 +214,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
     ''' This fills the closing and average rate cells for every company row in the grid for the
     ''' chosen period. Any exception stops the loop and is ignored.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridViewEntry, _
                                    ByRef cboPeriod As FMerge_LookUp) As Boolean
         Try
 

@@ -70,7 +70,7 @@ Public Class clsBatchKeyFinancialData
         '---------------------------------------------------------------------------
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                      ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                      ByRef lblPeriod As Label, _
                                      ByRef cboBatch As DrateTix.FMerge_LookUp) As Boolean
@@ -190,7 +190,7 @@ Public Class clsBatchKeyFinancialData
 
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                 ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                 ByRef cboPeriod As DrateTix.FMerge_LookUp, _
@@ -268,7 +268,7 @@ Public Class clsBatchKeyFinancialData
 
     End Function
 
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                   ByRef strBatchName As String, _
                                   ByRef chkIsMultiplePeriod As CheckBox, _
                                   ByRef sFormName As String) As Boolean
@@ -474,7 +474,7 @@ Public Class clsBatchKeyFinancialData
         End Try
     End Function
 
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                       ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                       ByRef chkIsMultiplePeriod As CheckBox, _
                                       ByRef chkAll As CheckBox, _

@@ -38,7 +38,7 @@ Public Class clsRptKeyFinancialData
     ''' Binds the group and entity lookups to the current group and fills the period lookup. The
     ''' label shows the transaction year type.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
                                     ByRef cboGroup As FMerge_LookUp, ByRef cboEnntity As FMerge_LookUp, _
                                     ByRef lblFromPeriod As Label) As Boolean
         Try
@@ -70,7 +70,7 @@ Public Class clsRptKeyFinancialData
     ''' Binds the key financial items of the group and appends an unbound Select checkbox
     ''' column.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgObject As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgObject As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
             'Initialisation du DataGridView
             'Add select as checkbox
@@ -162,7 +162,7 @@ Public Class clsRptKeyFinancialData
     ''' Validation order is period range, then year-to-period, then group or entity, then report
     ''' format. Only the first failure is flagged, because each check exits.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef cboFromPeriod As FMerge_LookUp, _
                                 ByRef cboToPeriod As FMerge_LookUp, _
                                 ByRef lblFromPeriod As Label, _
@@ -235,7 +235,7 @@ Public Class clsRptKeyFinancialData
     ''' the from start date must not be later than the to start date. Periods are compared by
     ''' start date, not by code.
     ''' </summary>
-    Private Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, _
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, _
                                  ByRef cboToPeriod As FMerge_LookUp, ByRef lblFromPeriod As Label, _
                                  ByRef lblToPeriod As Label) As Boolean
         Try
@@ -282,7 +282,7 @@ Public Class clsRptKeyFinancialData
     ''' Returns the start date of the chosen period as text. Returns an empty string when no row
     ''' matches or the query fails.
     ''' </summary>
-    Private Function gf_RetrieveRecord(ByRef cboPeriod As DrateTix.FMerge_LookUp) As String
+    Private Overloads Function gf_RetrieveRecord(ByRef cboPeriod As DrateTix.FMerge_LookUp) As String
         Try
             gf_RetrieveRecord = ""
             Dim dsTemp As New DataSet

@@ -76,7 +76,7 @@ Public Class clsRptKeyFinancialData_Bs
     ''' Sets up the pickers' queries. Group and entity lists are both limited to the current
     ''' clsData.GroupId, so they only offer rows of the signed-in group.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp,
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp,
                                      ByRef cboEnntity As FMerge_LookUp, ByRef cboLevel As FMerge_LookUp,
                                      ByRef lblFromPeriod As Label) As Boolean
         Try
@@ -127,7 +127,7 @@ Public Class clsRptKeyFinancialData_Bs
     ''' Returns True only when every check passes. Each Exit Function leaves without setting the
     ''' return value, so the caller gets False and the first failing control carries the error.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp,
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp,
                                 ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef cboLevel As FMerge_LookUp,
                                 ByRef dgReportList As FMerge_DataGridViewEntry, ByRef intCustomize As Integer) As Boolean
 

@@ -51,7 +51,7 @@ Public Class clsRptKeyFinancialData_IS
     ''' Sets up the group, entity, period and level lookups and shows the transaction year type on
     ''' lblFromPeriod. The lookups run their own queries from the settings given here.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEnntity As DrateTix.FMerge_LookUp, ByRef cboLevel As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEnntity As DrateTix.FMerge_LookUp, ByRef cboLevel As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
         Try
             'Get year type
             pgTransactionYearType = clsData.TransactionYearType
@@ -88,7 +88,7 @@ Public Class clsRptKeyFinancialData_IS
     ''' Loads the key financial items of the given report type for the current group into the grid
     ''' and adds a Select checkbox column.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgObject As FMerge_DataGridViewEntry, ByRef sType As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgObject As FMerge_DataGridViewEntry, ByRef sType As String) As Boolean
         Try
             'Declare variable
             Dim objDS As New DataSet
@@ -131,7 +131,7 @@ Public Class clsRptKeyFinancialData_IS
             gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboLevel As DrateTix.FMerge_LookUp, ByRef dgReportList As DrateTix.FMerge_DataGridViewEntry, ByRef intCustomize As Integer) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboLevel As DrateTix.FMerge_LookUp, ByRef dgReportList As DrateTix.FMerge_DataGridViewEntry, ByRef intCustomize As Integer) As Boolean
         Try
             ErrorProvider.Clear()
             Dim intCount As Integer

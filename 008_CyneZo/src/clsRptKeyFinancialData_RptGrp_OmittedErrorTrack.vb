@@ -46,7 +46,7 @@ Public Class clsRptKeyFinancialData_RptGrp_OmittedErrorTrack
     ''' <summary>
     ''' Sets up the lookups that gf_Validate and gf_ProcessReport read from, so it runs first.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboKeyFinancialDataSetup As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboKeyFinancialDataSetup As FMerge_LookUp) As Boolean
         Try
 
             pgTransactionYearType = TransactionYearType
@@ -77,7 +77,7 @@ Public Class clsRptKeyFinancialData_RptGrp_OmittedErrorTrack
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboKeyFinancialDataSetup As FMerge_LookUp, ByRef chkSelectAll As CheckBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboKeyFinancialDataSetup As FMerge_LookUp, ByRef chkSelectAll As CheckBox) As Boolean
         Try
             ' Clears marks left by an earlier attempt so only the current failure shows.
             ErrorProvider.Clear()

@@ -39,7 +39,7 @@ Public Class clsTrxKeyFinancial_JEReminder
     ''' period lookup. The year type must be read before the period overload runs, because that
     ''' overload writes it to the label.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntitySec As DrateTix.FMerge_LookUp, ByRef cboInvestingCo As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntitySec As DrateTix.FMerge_LookUp, ByRef cboInvestingCo As DrateTix.FMerge_LookUp) As Boolean
         Try
             pgTransactionYearType = FMergeBusiness.clsData.TransactionYearType
 
@@ -77,7 +77,7 @@ Public Class clsTrxKeyFinancial_JEReminder
     ''' <summary>
     ''' Any exception from the period lookup or the label is swallowed without a message.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
         Try
             FMergeBusiness.clsExtended.gf_retrieveLookUpPeriod(cboPeriod)
             lblFromPeriod.Text = pgTransactionYearType

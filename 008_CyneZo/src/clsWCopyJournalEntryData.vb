@@ -38,7 +38,7 @@ Public Class clsWCopyJournalEntryData
     ''' Sets up the reporting group and period lookups and shows the year type. Exceptions are
     ''' swallowed.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
 
         Try
 

@@ -40,7 +40,7 @@ Public Class clsW_CustomReportSegment
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgObject As FMerge_DataGridViewEntry, ByRef dgCriteria As FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgObject As FMerge_DataGridViewEntry, ByRef dgCriteria As FMerge_DataGridViewEntry) As Boolean
         Try
             Dim sCriteriaSQL As String
             sCriteriaSQL = "Finproc_Trx_Custom_Report_MainSelect"
@@ -198,7 +198,7 @@ Public Class clsW_CustomReportSegment
     ''' Lists the group's segment disclosure headers and ticks the ones already saved for the given
     ''' report.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgCapitalExpenditure As FMerge_DataGridViewEntry, ByRef sFinCustomReport As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgCapitalExpenditure As FMerge_DataGridViewEntry, ByRef sFinCustomReport As String) As Boolean
         Try
             Dim sCapitalExpenditure As String = "SELECT A.Fin_SegmentInfoHeaderCode, HeaderCode, A.Description AS MainDesc " & _
                                                 "FROM M_SegmentInfo_Header A WITH (NOLOCK) " & _
@@ -290,7 +290,7 @@ Public Class clsW_CustomReportSegment
     ''' Saves the header, the detail lines, the extras and the chosen headers in one transaction.
     ''' The commit runs only when every step returns True.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgFormula As FMerge_DataGridViewEntry, ByRef sRptType As String, ByRef txtReportCode As FMerge_TextBox, txtReportName As FMerge_TextBox, _
+    Public Overloads Function gf_SaveRecord(ByRef dgFormula As FMerge_DataGridViewEntry, ByRef sRptType As String, ByRef txtReportCode As FMerge_TextBox, txtReportName As FMerge_TextBox, _
                                   ByRef dtblExtra As DataTable, ByRef dgCapitalExpenditure As FMerge_DataGridViewEntry, ByRef sFormName As String) As Boolean
         Try
             gf_SaveRecord = True

@@ -30,7 +30,7 @@ Public Class clsBudget_BS
     ''' Sets the queries of the group, entity, level and plan lookups and of the period lookup, then
     ''' picks the default group.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, _
         ByRef cboGroup As FMerge_LookUp, _
         ByRef cboEnntity As FMerge_LookUp, _
         ByRef chkJournal As CheckBox, _
@@ -114,7 +114,7 @@ ByRef lblFromPeriod As Label) As Boolean
     ''' current group and adds a Select check box column. gf_Validate later requires exactly one
     ''' ticked row.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgObject As FMerge_DataGridViewEntry, ByRef cboGroup As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgObject As FMerge_DataGridViewEntry, ByRef cboGroup As FMerge_LookUp) As Boolean
         Try
 
             Dim chkSelect As New DataGridViewCheckBoxColumn()
@@ -191,7 +191,7 @@ ByRef lblFromPeriod As Label) As Boolean
     ''' The adjustment group is required only while its lookup is visible and actual-equals-budget
     ''' is off. Checks stop at the first failure, so only one error icon shows at a time.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboAdjustemntGroup As FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboAdjustemntGroup As FMerge_LookUp, _
                                 ByRef chkActualEqualBudget As CheckBox, ByRef cboView As FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
@@ -622,7 +622,7 @@ ByRef lblFromPeriod As Label) As Boolean
     ''' Checks run in the order period, group or entity, level, plan, then report format, and stop
     ''' at the first failure. intCustomize returns the Fin_CustomReport value of the ticked row.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp, _
                                ByRef cboGroup As FMerge_LookUp, _
                                ByRef cboEntity As FMerge_LookUp, _
                                 ByRef cboLevel As FMerge_LookUp, _

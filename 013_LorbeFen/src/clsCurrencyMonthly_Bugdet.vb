@@ -39,13 +39,13 @@ Public Class clsCurrencyMonthly_Bugdet
         Return Replace(CStr(value), "'", "''")
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As System.Windows.Forms.Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As System.Windows.Forms.Label) As Boolean
         ' gf_CheckMultiPeriod reads this field, so this overload must run before it.
         pgTransactionYearType = strTransactionYearType
         gf_retrieveLookUpPeriod(cboPeriod, "")
         lblPeriod.Text = pgTransactionYearType
     End Function
-    Public Function gf_IntializeForm(ByRef dgvCurrency As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvCurrency As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
             ' Clearing first lets the grid be initialised again without duplicating columns.
             If dgvCurrency.Columns.Count > 0 Then
@@ -98,7 +98,7 @@ Public Class clsCurrencyMonthly_Bugdet
     ''' Rebuilds the grid, lists currencies, then overlays rates for the selected period from budget
     ''' or actual data.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvCurrency As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sSelectType As String, Optional ByRef CopyType As String = "") As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvCurrency As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sSelectType As String, Optional ByRef CopyType As String = "") As Boolean
         Try
             Dim dsTmp As DataSet
             Dim sSQL As String
@@ -204,7 +204,7 @@ Public Class clsCurrencyMonthly_Bugdet
     ''' Writes one audit trail entry, then sends every grid row to the budget insert or update
     ''' procedure.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvCurrency As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvCurrency As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sFormName As String) As Boolean
         Try
             Dim dsCheck As New DataSet
             Dim objParamAverageRate, objParamClosingRate, objParamCurrency, objParamPeriod, objParamTemp As SqlClient.SqlParameter
@@ -337,7 +337,7 @@ Public Class clsCurrencyMonthly_Bugdet
             gf_CheckMultiPeriod = False
         End Try
     End Function
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvCurrency As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvCurrency As DrateTix.FMerge_DataGridViewEntry) As Boolean
 
         Try
             gf_Validate = True

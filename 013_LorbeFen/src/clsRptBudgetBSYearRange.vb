@@ -60,7 +60,7 @@ Public Class clsRptBudgetBSYearRange
     ''' <summary>
     ''' Configures the lookups and picks default From and To years for the current group.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                      ByRef cboEnntity As DrateTix.FMerge_LookUp, _
                                      ByRef cboFromYear As DrateTix.FMerge_LookUp, _
                                      ByRef cboToYear As DrateTix.FMerge_LookUp, _
@@ -563,7 +563,7 @@ Public Class clsRptBudgetBSYearRange
     ''' <summary>
     ''' Checks the selections in screen order and stops at the first invalid one.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef cboFromYear As DrateTix.FMerge_LookUp, _
                                 ByRef cboToYear As DrateTix.FMerge_LookUp, _
                                 ByRef cboReportingPeriod As DrateTix.FMerge_LookUp, _

@@ -30,7 +30,7 @@ Public Class clsTrxBudget_JEReminder
     ''' Fills every lookup on the form. Errors go to the shared handler. There is no Return, so the
     ''' result is always False.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntitySec As DrateTix.FMerge_LookUp, ByRef cboInvestingCo As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntitySec As DrateTix.FMerge_LookUp, ByRef cboInvestingCo As DrateTix.FMerge_LookUp) As Boolean
         Try
             'initialize period lookup
             pgTransactionYearType = TransactionYearType
@@ -68,7 +68,7 @@ Public Class clsTrxBudget_JEReminder
     ''' If the period lookup fails, the error is caught without a message and the label keeps its
     ''' old text.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
         Try
             'initialize period lookup
             FMergeBusiness.clsExtended.gf_retrieveLookUpPeriod(cboPeriod)

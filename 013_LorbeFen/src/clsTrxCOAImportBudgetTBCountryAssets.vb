@@ -36,7 +36,7 @@ Public Class clsTrxCOAImportBudgetTBCountryAssets
     ''' compares net balances only, so grid Debit 300 and Credit 100 pass against an account Debit
     ''' 200 and Credit 0.
     ''' </summary>
-    Public Function gf_Validate(ByRef sCode As String, ByRef sDesc As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef sFDebit As String, ByRef sFCredit As String) As Boolean
+    Public Overloads Function gf_Validate(ByRef sCode As String, ByRef sDesc As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef sFDebit As String, ByRef sFCredit As String) As Boolean
         Dim TotalCredit As Decimal
         Dim TotalDebit As Decimal
         Dim TotalFCredit As Decimal
@@ -76,7 +76,7 @@ Public Class clsTrxCOAImportBudgetTBCountryAssets
     ''' This dispatches on sType. "Main" returns the account code and description, and "Country"
     ''' builds the country grid. "Balance" and any other value leave the result as Nothing.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sImportCode As String, ByRef sType As String, ByRef sFinBudgetPlanCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef FinCOACode As String, ByRef FinPeriodCode As String, Optional ByRef subEntityCode As String = "", Optional ByRef sRate As Double = 0, Optional ByRef TBType As String = "", Optional ByRef sForexDebit As Double = 0, Optional ByRef sForexCredit As Double = 0) As DataSet
+    Public Overloads Function gf_RetrieveRecord(ByRef sImportCode As String, ByRef sType As String, ByRef sFinBudgetPlanCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef FinCOACode As String, ByRef FinPeriodCode As String, Optional ByRef subEntityCode As String = "", Optional ByRef sRate As Double = 0, Optional ByRef TBType As String = "", Optional ByRef sForexDebit As Double = 0, Optional ByRef sForexCredit As Double = 0) As DataSet
 
         Try
 
@@ -250,7 +250,7 @@ Public Class clsTrxCOAImportBudgetTBCountryAssets
     ''' Errors inside the save are rolled back and reported by SaveSummaryRecord itself. This catch
     ''' only handles anything raised outside that.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
             SaveSummaryRecord(sImportCode, dgvDetails)
         Catch ex As Exception

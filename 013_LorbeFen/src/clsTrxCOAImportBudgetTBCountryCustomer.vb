@@ -36,7 +36,7 @@ Public Class clsTrxCOAImportBudgetTBCountryCustomer
     ''' amounts are compared, so a grid netting 500 debit minus 200 credit passes against a header
     ''' of 1000 and 700, because both net to 300.
     ''' </summary>
-    Public Function gf_Validate(ByRef sCode As String, ByRef sDesc As String, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef sFDebit As String, ByRef sFCredit As String) As Boolean
+    Public Overloads Function gf_Validate(ByRef sCode As String, ByRef sDesc As String, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef sFDebit As String, ByRef sFCredit As String) As Boolean
         Try
             gf_Validate = True
             Dim TotDebit As Decimal
@@ -77,7 +77,7 @@ Public Class clsTrxCOAImportBudgetTBCountryCustomer
     ''' <summary>
     ''' The sType argument selects the load. "Balance" and any unknown value return Nothing.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sImportCode As String, ByRef sType As String, ByRef sFinBudgetPlanCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef FinCOACode As String, ByRef FinPeriodCode As String, Optional ByRef subEntityCode As String = "", Optional ByRef sRate As Double = 0, Optional ByRef TBType As String = "", Optional ByRef sForexDebit As Double = 0, Optional ByRef sForexCredit As Double = 0) As DataSet
+    Public Overloads Function gf_RetrieveRecord(ByRef sImportCode As String, ByRef sType As String, ByRef sFinBudgetPlanCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef sDebit As String, ByRef sCredit As String, ByRef FinCOACode As String, ByRef FinPeriodCode As String, Optional ByRef subEntityCode As String = "", Optional ByRef sRate As Double = 0, Optional ByRef TBType As String = "", Optional ByRef sForexDebit As Double = 0, Optional ByRef sForexCredit As Double = 0) As DataSet
         Try
             Select Case sType
                 Case "Main"
@@ -268,7 +268,7 @@ Public Class clsTrxCOAImportBudgetTBCountryCustomer
         End Try
     End Function
 
-    Public Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry) As Boolean
         Try
 
 

@@ -40,7 +40,7 @@ Public Class clsTrxCOAImportBudgetTBIndustries
     ''' compared, so rows that shift amounts between sides with the same net pass. Example: grid
     ''' 300/100 against header 500/300 both net to 200 and pass.
     ''' </summary>
-    Public Function gf_Validate(ByRef sCode As String, ByRef sDesc As String, _
+    Public Overloads Function gf_Validate(ByRef sCode As String, ByRef sDesc As String, _
                                 ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
                                 ByRef sDebit As String, ByRef sCredit As String, _
                                 ByRef sFDebit As String, ByRef sFCredit As String) As Boolean
@@ -87,7 +87,7 @@ Public Class clsTrxCOAImportBudgetTBIndustries
     ''' industry grid. "Balance" and any other value return Nothing. The forex debit and credit
     ''' arguments are not passed on.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sImportCode As String, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sImportCode As String, _
                                       ByRef sType As String, _
                                       ByRef sFinBudgetPlanCode As String, _
                                       ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
@@ -311,7 +311,7 @@ Public Class clsTrxCOAImportBudgetTBIndustries
 
     End Function
 
-    Public Function gf_SaveRecord(ByRef sImportCode As String, _
+    Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, _
                                   ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
 
         Try

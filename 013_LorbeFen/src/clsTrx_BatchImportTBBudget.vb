@@ -46,7 +46,7 @@ Public Class clsTrx_BatchImportTBBudget
     ''' first 10, the multi-period steps add 86 more and the single-period steps add 58. The final
     ''' value is then forced to 100.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp, ByRef cboPlan As FMerge_LookUp, ByRef strDirectory As String, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp, ByRef cboPlan As FMerge_LookUp, ByRef strDirectory As String, _
                                   ByRef intRow As Integer, ByRef chkMultiplePeriod As CheckBox, ByRef rbtnYTD As RadioButton, ByRef sFormName As String) As Boolean
         Try
             Dim ctlEntity As New FMerge_LookUp
@@ -480,7 +480,7 @@ Public Class clsTrx_BatchImportTBBudget
     ''' and duplicate balances. Progress restarts at 0 and grows by 4 per check, reaching 16, or 12
     ''' when blnReImport is True.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef strDirectory As String, cboPeriod As FMerge_LookUp, ByRef cboPlan As FMerge_LookUp, ByRef intRow As Integer, ByRef blnReImport As Boolean) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef strDirectory As String, cboPeriod As FMerge_LookUp, ByRef cboPlan As FMerge_LookUp, ByRef intRow As Integer, ByRef blnReImport As Boolean) As Boolean
 
         Try
             Dim ctlEntity As New FMerge_LookUp
@@ -556,7 +556,7 @@ Public Class clsTrx_BatchImportTBBudget
     ''' Refills the closing and average rates of every row for the chosen period and locks them so
     ''' that they cannot be edited per row.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp) As Boolean
         Try
             Dim ctlEntity As New FMerge_LookUp
             Dim ctlLocalClosingForex As New FMerge_NumberBox
@@ -604,7 +604,7 @@ Public Class clsTrx_BatchImportTBBudget
     ''' columns are inserted at fixed positions 8 to 14, so the stored procedure's result must
     ''' supply at least 8 columns ahead of them.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboBatch As FMerge_LookUp, ByRef cboPlan As FMerge_LookUp, ByRef chkMultiplePeriod As CheckBox) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboBatch As FMerge_LookUp, ByRef cboPlan As FMerge_LookUp, ByRef chkMultiplePeriod As CheckBox) As Boolean
         Dim dtTempResult1 As DataTable
         Dim dsTempResult As DataSet
         Dim sprmParameter1 As SqlParameter
@@ -738,7 +738,7 @@ Public Class clsTrx_BatchImportTBBudget
     ''' deletes every row of the batch for the group, and then inserts one row per ticked entity.
     ''' The directory, YTD, monthly and multi-period flags are the same on every inserted row.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef txtDirectory As String, ByRef cboPeriod As FMerge_LookUp, ByRef cboPlan As FMerge_LookUp, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef txtDirectory As String, ByRef cboPeriod As FMerge_LookUp, ByRef cboPlan As FMerge_LookUp, _
                                   ByRef strBatchName As String, ByRef rbtnYTD As RadioButton, ByRef rbtnCM As RadioButton, ByRef chkMultiplePeriod As CheckBox, ByRef sFormName As String) As Boolean
         Dim iRowCount As Integer
         Dim sprmGroupCode As SqlParameter
@@ -847,7 +847,7 @@ Public Class clsTrx_BatchImportTBBudget
     ''' the batch has rows for this plan and group and leaves the form unchanged. When the batch is
     ''' empty, it clears every file name and the folder and returns False.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef txtImportLocation As FMerge_TextBox, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef txtImportLocation As FMerge_TextBox, _
                                    ByRef cboBatch As FMerge_LookUp, ByRef cboPlan As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, _
                                    ByRef lblPeriod As Label, ByRef chkMultiplePeriod As CheckBox, ByRef rbtnYTD As RadioButton, _
                                    ByRef rbtnCM As RadioButton, Optional ByRef chkAll As CheckBox = Nothing, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
@@ -982,7 +982,7 @@ Public Class clsTrx_BatchImportTBBudget
     ''' Every run needs a plan, an existing folder, at least one ticked row, and a file name on
     ''' every ticked row.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtLocation As FMerge_TextBox, ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatchName As FMerge_LookUp, ByRef cboPlan As FMerge_LookUp, Optional ByVal Type As String = "Save") As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtLocation As FMerge_TextBox, ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatchName As FMerge_LookUp, ByRef cboPlan As FMerge_LookUp, Optional ByVal Type As String = "Save") As Boolean
         Dim iSelectedCount As Integer
         Dim iRowCount As Integer
         Dim iRowCount1 As Integer
@@ -1079,7 +1079,7 @@ Public Class clsTrx_BatchImportTBBudget
     ''' <summary>
     ''' The folder must be non-blank and must exist. On failure the textbox gets the focus.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtLocation As FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtLocation As FMerge_TextBox) As Boolean
 
         Try
             ErrorProvider.Clear()

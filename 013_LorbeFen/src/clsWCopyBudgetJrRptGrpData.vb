@@ -40,7 +40,7 @@ Public Class clsWCopyBudgetJrRptGrpData
     ''' Both group lookups get the same reporting-group query, so the from and to lists always offer
     ''' the same choices. The period lookup is loaded with an empty filter.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboToGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboToGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                      ByRef lblPeriod As System.Windows.Forms.Label) As Boolean
 
         Try
@@ -66,7 +66,7 @@ Public Class clsWCopyBudgetJrRptGrpData
     ''' Description, while callers read the key column by name, as in
     ''' Text("Fin_BudgetReportingCode").
     ''' </summary>
-    Private Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp) As Boolean
+    Private Overloads Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp) As Boolean
 
         Try
 
@@ -92,7 +92,7 @@ Public Class clsWCopyBudgetJrRptGrpData
     ''' The filter checkbox, filter text and to-group go to the procedure as they are. Returns False
     ''' if the query or the grid layout fails.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvJournal As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef dgvJournal As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                        ByRef cboToGroup As DrateTix.FMerge_LookUp, ByRef chkFilterCopyData As System.Windows.Forms.CheckBox, ByRef sFilter As String) As Boolean
 
         Dim lDataSet As DataSet
@@ -140,7 +140,7 @@ Public Class clsWCopyBudgetJrRptGrpData
     ''' load from adding a second Select column. Every column named below must be in the result, or
     ''' the layout throws and this returns False.
     ''' </summary>
-    Private Function gf_IntializeForm(ByRef dgvJournal As DrateTix.FMerge_DataGridViewEntry, ByRef lDataSet As DataSet) As Boolean
+    Private Overloads Function gf_IntializeForm(ByRef dgvJournal As DrateTix.FMerge_DataGridViewEntry, ByRef lDataSet As DataSet) As Boolean
 
         Dim dgColChk As System.Windows.Forms.DataGridViewCheckBoxColumn
 

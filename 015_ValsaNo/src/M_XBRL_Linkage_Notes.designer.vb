@@ -1116,4 +1116,41 @@ Partial Class M_XBRL_Linkage_Notes
 
     End Sub
 
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents lblDetails As System.Windows.Forms.Label
+    Friend WithEvents lblDetailLine As System.Windows.Forms.Label
+    Friend WithEvents bpnlAccAmtSetup As VbPowerPack.BlendPanel
+    Friend WithEvents lblColElementText As System.Windows.Forms.Label
+    Friend WithEvents lblNTFSSubTransTo As System.Windows.Forms.Label
+    Friend WithEvents lblNTFSSubTransFrom As System.Windows.Forms.Label
+    Friend WithEvents lblNTFSMainTransaction As System.Windows.Forms.Label
+    Friend WithEvents lblXBRLCategory As System.Windows.Forms.Label
+    Friend WithEvents lblXBRLWorksheet As System.Windows.Forms.Label
+    Friend WithEvents lblXBRLItem As System.Windows.Forms.Label
+    Friend WithEvents lblElementText As System.Windows.Forms.Label
+    Friend WithEvents lblElementID As System.Windows.Forms.Label
+    Friend WithEvents lblXBRLSection As System.Windows.Forms.Label
+    Friend WithEvents lblValueType As System.Windows.Forms.Label
+    Friend WithEvents lblNature As System.Windows.Forms.Label
+    Friend WithEvents lblXBRLSet As System.Windows.Forms.Label
+    Friend WithEvents lblNTFSSubCategory As System.Windows.Forms.Label
+    Friend WithEvents lblNotesMainCategory As System.Windows.Forms.Label
+    Friend WithEvents lblLinkageSetupLine As System.Windows.Forms.Label
+    Friend WithEvents lblLinkageSetup As System.Windows.Forms.Label
+    Friend WithEvents lblTemplate As System.Windows.Forms.Label
+    Friend WithEvents lblItem As System.Windows.Forms.Label
+    Friend WithEvents lblItemLine As System.Windows.Forms.Label
+    Friend WithEvents lblCategoryLine As System.Windows.Forms.Label
+    Friend WithEvents lblCategory As System.Windows.Forms.Label
+    Friend WithEvents TabExceptionCategory As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlJournalEntry As VbPowerPack.BlendPanel
+    Friend WithEvents lblEntityCategoryLine As System.Windows.Forms.Label
+    Friend WithEvents TabExceptionItem As System.Windows.Forms.TabPage
+    Friend WithEvents BlendPanel1 As VbPowerPack.BlendPanel
+    Friend WithEvents lblEntityItemLine As System.Windows.Forms.Label
+    Friend WithEvents lblObreRixSource As System.Windows.Forms.Label
+    Friend WithEvents lblDesc As System.Windows.Forms.Label
+    Friend WithEvents lblCode As System.Windows.Forms.Label
+    Friend WithEvents lblSetup As System.Windows.Forms.Label
+    Friend WithEvents lblSetupLine As System.Windows.Forms.Label
 End Class

@@ -2214,4 +2214,23 @@ Partial Class Trx_CFReconWorkingTool
         Me.ResumeLayout(False)
 
     End Sub
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents lblNotice As System.Windows.Forms.Label
+    Friend WithEvents cboSubCategory As DrateTix.FMerge_LookUp
+    Friend WithEvents lblSubCategory As System.Windows.Forms.Label
+    Friend WithEvents btnSOCFEffect As VbPowerPack.ImageButton
+    Friend WithEvents btnSOCFProfit As VbPowerPack.ImageButton
+    Friend WithEvents btnProcess As System.Windows.Forms.Button
+    Friend WithEvents lblLevel As System.Windows.Forms.Label
+    Friend WithEvents lblSOCFTitle As System.Windows.Forms.Label
+    Friend WithEvents lblSOCFEnd As System.Windows.Forms.Label
+    Friend WithEvents lblSOCFVar As System.Windows.Forms.Label
+    Friend WithEvents txtSOCFVar As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblSOCFLineFIVE As System.Windows.Forms.Label
+    Friend WithEvents txtSOCFBalCF As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblSOCFLineFOUR As System.Windows.Forms.Label
+    Friend WithEvents lblSOCFLineTHREE As System.Windows.Forms.Label
+    Friend WithEvents txtSOCFEnd As DrateTix.FMerge_NumberBox
+    Friend WithEvents btnGenerateCode As System.Windows.Forms.Button
+    Friend WithEvents btnGenerateDesc As System.Windows.Forms.Button
 End Class

@@ -1739,4 +1739,52 @@ Partial Class Trx_Compare_Tool
         Me.ResumeLayout(False)
 
     End Sub
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents cboEntity As DrateTix.FMerge_LookUp
+    Friend WithEvents lblPeriod As System.Windows.Forms.Label
+    Friend WithEvents cboPeriod As DrateTix.FMerge_LookUp
+    Friend WithEvents lblDetailLine As System.Windows.Forms.Label
+    Friend WithEvents lblDetails As System.Windows.Forms.Label
+    Friend WithEvents tabComparing As System.Windows.Forms.TabControl
+    Friend WithEvents TabCompareTB As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlCompareTB As VbPowerPack.BlendPanel
+    Friend WithEvents lblTBNet As System.Windows.Forms.Label
+    Friend WithEvents txtTBNet As DrateTix.FMerge_NumberBox
+    Friend WithEvents txtTBCredit As DrateTix.FMerge_NumberBox
+    Friend WithEvents btnTBAddCode As System.Windows.Forms.Button
+    Friend WithEvents txtTBDebit As DrateTix.FMerge_NumberBox
+    Friend WithEvents lblTBTotal As System.Windows.Forms.Label
+    Friend WithEvents dgvTB As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblTBLine As System.Windows.Forms.Label
+    Friend WithEvents lblTB As System.Windows.Forms.Label
+    Friend WithEvents TabCompareMapping As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlMapping As VbPowerPack.BlendPanel
+    Friend WithEvents dgvMappingDetail As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents cboMappingSort As DrateTix.FMerge_LookUp
+    Friend WithEvents lblMappingSort As System.Windows.Forms.Label
+    Friend WithEvents btnMapAdd As System.Windows.Forms.Button
+    Friend WithEvents dgvMapping As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblMappingLine As System.Windows.Forms.Label
+    Friend WithEvents lblMapping As System.Windows.Forms.Label
+    Friend WithEvents TabCompareL2 As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlLevel2 As VbPowerPack.BlendPanel
+    Friend WithEvents dgvLevel2Detail As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents chkL2ExpectedValue As System.Windows.Forms.CheckBox
+    Friend WithEvents chkL2NetVar As System.Windows.Forms.CheckBox
+    Friend WithEvents chkL2VarZero As System.Windows.Forms.CheckBox
+    Friend WithEvents dgvLevel2 As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents lblLevel2Line As System.Windows.Forms.Label
+    Friend WithEvents lblLevel2 As System.Windows.Forms.Label
+    Friend WithEvents TabCompareL3 As System.Windows.Forms.TabPage
+    Friend WithEvents bpnlLevel3 As VbPowerPack.BlendPanel
+    Friend WithEvents dgvLevel3Detail As DrateTix.FMerge_DataGridViewEntry
+    Friend WithEvents TabCompareL4 As System.Windows.Forms.TabPage
+    Friend WithEvents TabCompareSingle As System.Windows.Forms.TabPage
+    Friend WithEvents BlendPanel1 As VbPowerPack.BlendPanel
+    Friend WithEvents txtDescription As DrateTix.FMerge_TextBox
+    Friend WithEvents lblDescription As System.Windows.Forms.Label
+    Friend WithEvents txtCode As DrateTix.FMerge_TextBox
+    Friend WithEvents lblCode As System.Windows.Forms.Label
+    Friend WithEvents cboVersion As DrateTix.FMerge_LookUp
+    Friend WithEvents lblVersion As System.Windows.Forms.Label
 End Class

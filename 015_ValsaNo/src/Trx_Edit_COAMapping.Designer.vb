@@ -1247,4 +1247,13 @@ Partial Class Trx_Edit_COAMapping
         Me.ResumeLayout(False)
 
     End Sub
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents lblTBType As System.Windows.Forms.Label
+    Friend WithEvents lblMappingSort As System.Windows.Forms.Label
+    Friend WithEvents pnlEffectiveCOA As System.Windows.Forms.Panel
+    Friend WithEvents lblUpdateEffectiveCOA As System.Windows.Forms.Label
+    Friend WithEvents lblEffectiveFrom As System.Windows.Forms.Label
+    Friend WithEvents lblEffectiveYear As System.Windows.Forms.Label
+    Friend WithEvents lblCode As System.Windows.Forms.Label
+    Friend WithEvents lblDescription As System.Windows.Forms.Label
 End Class

@@ -20,7 +20,7 @@ Partial Public Class clsAutomationCFTemplate
     ''' rows, not just the failing one. An empty main table still begins and commits a transaction
     ''' and returns True.
     ''' </summary>
-    Private Function gf_SaveRecord(ByRef dtblCFTemplateMain As DataTable, ByRef dtblMovement As DataTable, _
+    Private Overloads Function gf_SaveRecord(ByRef dtblCFTemplateMain As DataTable, ByRef dtblMovement As DataTable, _
                                    ByRef dtblTransfer As DataTable, ByRef dtblNonCash As DataTable, _
                                    ByRef dtblNCIAcq As DataTable, ByRef dtblWorkCapital As DataTable, _
                                    ByRef cboGroup As DrateTix.FMerge_LookUp, _

@@ -74,7 +74,7 @@ Partial Public Class clsAutomationCFTemplate
     ''' groups, while the entity lookup lists every entity in the group. Both return the
     ''' description.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                     ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
             With cboGroup
@@ -102,7 +102,7 @@ Partial Public Class clsAutomationCFTemplate
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                 ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                 ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                 ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, _

@@ -18,6 +18,21 @@ Partial Public Class clsAutomationIntercoOffset
     Private pclsAutomationCOA As clsAutomationCOA
     Private strErrorWsNme, strIntercoWsName As String
 
+    Public Overrides Function gf_DeleteRecord() As Boolean
+    End Function
+
+    Public Overrides Function gf_IntializeForm() As Boolean
+    End Function
+
+    Public Overrides Function gf_RetrieveRecord() As DataSet
+    End Function
+
+    Public Overrides Function gf_SaveRecord() As Boolean
+    End Function
+
+    Public Overrides Function gf_Validate() As Boolean
+    End Function
+
 #Region "Copy Function"
     Public Function gf_ValidateCopy(ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Dim i As Integer

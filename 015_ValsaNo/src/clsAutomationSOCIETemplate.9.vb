@@ -101,7 +101,7 @@ Partial Public Class clsAutomationSOCIETemplate
     ''' one transaction. Any failure on any row rolls back all rows, including those already saved,
     ''' and returns False. sErrorMsg is filled only when the failure raised an exception.
     ''' </summary>
-    Private Function gf_SaveRecord(ByRef dtblSOCIETemplateMain As DataTable, ByRef dtblOCI As DataTable, ByRef dtblSOCIE As DataTable, ByRef dtblPYAdj As DataTable, _
+    Private Overloads Function gf_SaveRecord(ByRef dtblSOCIETemplateMain As DataTable, ByRef dtblOCI As DataTable, ByRef dtblSOCIE As DataTable, ByRef dtblPYAdj As DataTable, _
                                   ByRef dtblTransfer As DataTable, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                   ByRef sErrorMsg As String) As Boolean
         Try

@@ -54,7 +54,7 @@ Partial Public Class clsAutomationSOCIETemplate
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
 
             'Get the Entity List 
@@ -90,7 +90,7 @@ Partial Public Class clsAutomationSOCIETemplate
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                 ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                 ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, _

@@ -40,7 +40,7 @@ Public Class clsBatchAdvIntercoAssoUnrealProfErrT : Inherits clsData
     ''' with All Entity ticked by default. The lookup columns carry the field name in Tag, which
     ''' gf_DatagridLookupColumn passes to AddLookupData.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, ByRef cboBatch As FMerge_LookUp, ByRef dgvSummary As FMerge_DataGridViewEntry, ByRef lblPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, ByRef cboBatch As FMerge_LookUp, ByRef dgvSummary As FMerge_DataGridViewEntry, ByRef lblPeriod As Label) As Boolean
         Try
             Dim lDataSet As DataSet
             Dim sSQLCmd As String
@@ -269,7 +269,7 @@ Public Class clsBatchAdvIntercoAssoUnrealProfErrT : Inherits clsData
     ''' row per selected transaction, all in one transaction. With no row selected, the existing
     ''' batch is removed and nothing new is written.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef txtLocation As FMerge_TextBox, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef txtLocation As FMerge_TextBox, _
                                        ByRef strBatchName As String, ByRef sFormName As String) As Boolean
 
         Dim sProcName As String
@@ -476,7 +476,7 @@ Public Class clsBatchAdvIntercoAssoUnrealProfErrT : Inherits clsData
     ''' entity picks and hides the unselected ones. bBatchValidate ends True only when the batch has
     ''' rows. Errors are swallowed.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
                                     ByRef cboBatch As FMerge_LookUp, ByRef txtLocation As FMerge_TextBox, _
                                     ByRef chkAll As CheckBox, _
                                     Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, _

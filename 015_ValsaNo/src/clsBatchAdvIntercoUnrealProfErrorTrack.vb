@@ -37,7 +37,7 @@ Public Class clsBatchAdvIntercoUnrealProfErrorTrack
         'NOT USE
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, ByRef cboBatch As FMerge_LookUp, ByRef dgvSummary As FMerge_DataGridViewEntry, ByRef lblPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, ByRef cboBatch As FMerge_LookUp, ByRef dgvSummary As FMerge_DataGridViewEntry, ByRef lblPeriod As Label) As Boolean
         Dim dsTemp As New DataSet
         Dim strSQL, sFilterExpression As String
         Dim iLoop As Integer
@@ -238,7 +238,7 @@ Public Class clsBatchAdvIntercoUnrealProfErrorTrack
 
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboBatch As FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboBatch As FMerge_LookUp, _
                                 ByRef txtLocation As FMerge_TextBox, ByRef cboPeriod As FMerge_LookUp, _
                                 ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef bIsSave As Boolean) As Boolean
         Dim i, j As Integer
@@ -323,7 +323,7 @@ Public Class clsBatchAdvIntercoUnrealProfErrorTrack
 
     End Function
 
-    Public Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
                                   ByRef txtLocation As FMerge_TextBox, _
                                   ByRef strBatchName As String, ByRef sFormName As String) As Boolean
 
@@ -509,7 +509,7 @@ Public Class clsBatchAdvIntercoUnrealProfErrorTrack
 
     End Function
 
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, _
                                       ByRef txtLocation As FMerge_TextBox, ByRef chkAll As CheckBox, Optional ByRef bBatchValidate As Boolean = False, _
                                       Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
 

@@ -60,7 +60,7 @@ Public Class clsBatchCFSimulationForeign
     ''' <param name="lblPeriod">Control Label</param>
     ''' <returns>Boolean</returns>
     ''' <remarks></remarks>
-    Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, _
+    Overloads Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, _
                               ByRef cboPeriod As FMerge_LookUp, _
                               ByRef cboBatch As FMerge_LookUp, _
                               ByRef lblPeriod As System.Windows.Forms.Label, _
@@ -204,7 +204,7 @@ Public Class clsBatchCFSimulationForeign
     ''' <param name="ErrorProvider">Object</param>
     ''' <returns>Boolean</returns>
     ''' <remarks></remarks>
-    Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                          ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                          ByRef cboBatch As DrateTix.FMerge_LookUp, _
                          ByRef txtLocation As DrateTix.FMerge_TextBox, _
@@ -304,7 +304,7 @@ ExitFunc:
     ''' <param name="txtLocation">Text Box</param>
     ''' <returns>Boolean</returns>
     ''' <remarks></remarks>
-    Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                          ByRef txtLocation As DrateTix.FMerge_TextBox) As Boolean
         Try
             gf_Validate = True
@@ -369,7 +369,7 @@ ExitFunc:
     ''' <param name="strBatchName">String</param>
     ''' <returns>Boolean</returns>
     ''' <remarks></remarks>
-    Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                            ByRef strBatchName As String, ByRef txtLocation As DrateTix.FMerge_TextBox, _
                            ByRef chkHideVarince As System.Windows.Forms.CheckBox, ByRef sFormName As String, _
                            ByRef chkHideSubEntityNoData As System.Windows.Forms.CheckBox, _
@@ -552,7 +552,7 @@ ExitFunc:
     ''' <param name="chkShowAll"></param>
     ''' <returns>Boolean</returns>
     ''' <remarks></remarks>
-    Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, _
+    Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef chkAll As System.Windows.Forms.CheckBox, _
                                ByRef chkHideVariance As System.Windows.Forms.CheckBox, ByRef chkHideSubEntityNoData As System.Windows.Forms.CheckBox, _
                                ByRef cboMethod As DrateTix.FMerge_LookUp, ByRef cboLevel As DrateTix.FMerge_LookUp, _

@@ -13,7 +13,7 @@ Partial Public Class clsBatchCashFlowExtra
     ''' value updates that batch. If any step fails, everything is rolled back and False is
     ''' returned, with sErrorMsg set only by exceptions or the child saves.
     ''' </summary>
-    Private Function gf_SaveRecord(ByRef sFinCode As String, ByRef cboEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, _
+    Private Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef cboEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, _
                                          ByRef dtblMvGroup As DataTable, ByRef dtblMvEntity As DataTable, _
                                          ByRef dtblTrfGroup As DataTable, ByRef dtblTrfEntity As DataTable, ByRef sErrorMsg As String, _
                                             ByRef dtblManualGroup As DataTable, ByRef dtblManualEntity As DataTable) As Boolean

@@ -9,7 +9,7 @@ Partial Public Class clsBatchCashFlowExtra
     ''' With bIsValidatedData True this only reports whether the batch has saved defaults; otherwise
     ''' it fills the controls and reports the result through bBatchValidate.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef chkAll As CheckBox, ByRef cboExportOption As DrateTix.FMerge_LookUp, ByRef cboImportOption As DrateTix.FMerge_LookUp, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef chkAll As CheckBox, ByRef cboExportOption As DrateTix.FMerge_LookUp, ByRef cboImportOption As DrateTix.FMerge_LookUp, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
         Try
             Dim dsCashFlowExtra As DataSet
             Dim dtCashFlowExtra As DataTable

@@ -10,7 +10,7 @@ Partial Public Class clsBatchCashFlowExtra
     ''' Replaces all eight caller variables with new, empty tables, so rows held in earlier tables
     ''' are not carried over. Movement and YTD tables share one layout.
     ''' </summary>
-    Private Function gf_IntializeForm(ByRef dtblMvGroup As DataTable, ByRef dtblMvEntity As DataTable, _
+    Private Overloads Function gf_IntializeForm(ByRef dtblMvGroup As DataTable, ByRef dtblMvEntity As DataTable, _
                                         ByRef dtblTrfGroup As DataTable, ByRef dtblTrfEntity As DataTable, _
                                         ByRef dtblMvGroupYTD As DataTable, ByRef dtblMvEntityYTD As DataTable, _
                                         ByRef dtblManualGroup As DataTable, ByRef dtblManualEntity As DataTable) As Boolean

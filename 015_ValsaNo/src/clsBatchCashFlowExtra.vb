@@ -56,7 +56,7 @@ Partial Public Class clsBatchCashFlowExtra
         'Here we are not validating any controls so, return false  
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                     ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                     ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                     ByRef lblPeriod As Label, _
@@ -210,7 +210,7 @@ Partial Public Class clsBatchCashFlowExtra
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                 ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                 ByRef txtLocation As DrateTix.FMerge_TextBox, _
@@ -321,7 +321,7 @@ Partial Public Class clsBatchCashFlowExtra
 
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtLocation As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtLocation As DrateTix.FMerge_TextBox) As Boolean
 
         'this function is used for validations 
         Try
@@ -373,7 +373,7 @@ Partial Public Class clsBatchCashFlowExtra
         End Try
     End Function
 
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                   ByRef strBatchName As String, _
                                   ByRef txtLocation As DrateTix.FMerge_TextBox, _
                                   ByRef cboExportOption As DrateTix.FMerge_LookUp, _

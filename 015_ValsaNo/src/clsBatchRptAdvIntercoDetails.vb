@@ -37,7 +37,7 @@ Public Class clsBatchRptAdvIntercoDetails
 
     Public Overrides Function gf_Validate() As Boolean
     End Function
-    Public Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboBatch As FMerge_LookUp, ByRef cboType As FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboBatch As FMerge_LookUp, ByRef cboType As FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
         Try
             ' The year type is read once at set-up and shown in lblPeriod.
             pgTransactionYearType = clsData.TransactionYearType
@@ -147,7 +147,7 @@ Public Class clsBatchRptAdvIntercoDetails
         Catch ex As Exception
         End Try
     End Function
-    Public Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef strBatchName As String, ByRef txtLocation As FMerge_TextBox, ByRef cboType As FMerge_LookUp, ByRef numTracehold As FMerge_NumberBox, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef strBatchName As String, ByRef txtLocation As FMerge_TextBox, ByRef cboType As FMerge_LookUp, ByRef numTracehold As FMerge_NumberBox, ByRef sFormName As String) As Boolean
         Try
             Dim parameterGroupCode As New SqlParameter("@GroupCode", SqlDbType.Int)
             Dim parameterDefaultDirectory As New SqlParameter("@DefaultDirectory", SqlDbType.NVarChar, 255)
@@ -286,7 +286,7 @@ Public Class clsBatchRptAdvIntercoDetails
             gf_RetrieveDeleteRecord = 0
         End Try
     End Function
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef txtLocation As FMerge_TextBox, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef txtLocation As FMerge_TextBox, _
                                       ByRef cboType As FMerge_LookUp, ByRef numTracehold As FMerge_NumberBox, ByRef chkAll As CheckBox, _
                                       Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, _
                                       Optional ByRef bIsValidatedData As Boolean = False) As Boolean

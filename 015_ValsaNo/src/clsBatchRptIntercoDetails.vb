@@ -35,7 +35,7 @@ Public Class clsBatchRptIntercoDetails
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboType As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboType As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
         Try
             pgTransactionYearType = clsData.TransactionYearType
 
@@ -170,7 +170,7 @@ Public Class clsBatchRptIntercoDetails
     ''' a time. Any sType other than "Save" skips the batch name checks. cboLevel may be Nothing,
     ''' and the level check is then skipped.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                 ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                 ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                 ByRef txtLocation As DrateTix.FMerge_TextBox, _
@@ -299,7 +299,7 @@ Public Class clsBatchRptIntercoDetails
     ''' name is removed first. The main row and one detail row per ticked entity are then inserted.
     ''' A failed audit write or any exception rolls everything back.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                   ByRef strBatchName As String, _
                                   ByRef txtLocation As DrateTix.FMerge_TextBox, _
                                   ByRef cboType As DrateTix.FMerge_LookUp, _
@@ -480,7 +480,7 @@ Public Class clsBatchRptIntercoDetails
     ''' the batch was found, fills the form, ticks its entities and hides the rest. Errors are
     ''' swallowed, and callers should read bBatchValidate rather than the return value.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                       ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                       ByRef txtLocation As DrateTix.FMerge_TextBox, _
                                       ByRef cboType As DrateTix.FMerge_LookUp, _

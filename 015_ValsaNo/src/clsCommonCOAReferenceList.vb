@@ -41,7 +41,7 @@ Public Class clsCommonCOAReferenceList
 #End Region
 
 
-    Public Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp) As Boolean
         Try
 
             With cboEntity
@@ -68,7 +68,7 @@ Public Class clsCommonCOAReferenceList
     ''' code or description contains the search text. Empty criteria gives LIKE '%%', which matches
     ''' every row.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvSearch As FMerge_DataGridViewEntry, ByRef rbtnTBCode As RadioButton, ByRef sSearchCriteria As String, ByRef sEntityCode As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSearch As FMerge_DataGridViewEntry, ByRef rbtnTBCode As RadioButton, ByRef sSearchCriteria As String, ByRef sEntityCode As String) As Boolean
         Dim dbcol As DataGridViewButtonColumn
         Dim dsEntity As DataSet
         Dim sSQL As String

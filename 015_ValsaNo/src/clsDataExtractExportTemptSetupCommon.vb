@@ -30,7 +30,7 @@ Public Class clsDataExtractExportTemptSetupCommon
     ''' <summary>
     ''' Fills the report group lookup from the system parameters of that type, sorted by ID.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboRptGrpEntity As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboRptGrpEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
             With cboRptGrpEntity
                 .ConnectionString = clsConnection.strConnection
@@ -61,7 +61,7 @@ Public Class clsDataExtractExportTemptSetupCommon
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboDataSource As DrateTix.FMerge_LookUp, ByRef cboDataFormat As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboDataSource As DrateTix.FMerge_LookUp, ByRef cboDataFormat As DrateTix.FMerge_LookUp) As Boolean
         Try
             ' The source is matched by its ParameterID, so the Case values below are parameter
             ' IDs, not the text shown in the list.

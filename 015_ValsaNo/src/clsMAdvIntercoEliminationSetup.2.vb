@@ -16,7 +16,7 @@ Partial Public Class clsMAdvIntercoEliminationSetup
     ''' is cleared first, so calling this again replaces the old layout and data rather than adding
     ''' to it.
     ''' </summary>
-    Private Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry,
+    Private Overloads Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry,
                                       ByRef dgCOA As FMerge_DataGridViewEntry,
                                       ByRef dgCOAAll As FMerge_DataGridViewEntry,
                                       ByRef dgCOAJournal As FMerge_DataGridViewEntry,

@@ -56,7 +56,7 @@ Partial Public Class clsMAdvIntercoEliminationSetup
     ''' "DetailsCOAExclude", "DetailsPercentage", "UserDefinePercentage", "DetailsJournal" and
     ''' "DetailsCOADistinct" are matched exactly, including case.
     ''' </summary>
-    Function gf_RetrieveRecord(ByRef sInterCoCode As String, _
+    Overloads Function gf_RetrieveRecord(ByRef sInterCoCode As String, _
                                ByRef sType As String) As DataSet
         Dim sSQL As String
         Dim sSafeInterCoCode As String
@@ -209,7 +209,7 @@ Partial Public Class clsMAdvIntercoEliminationSetup
     ''' sub-checks that call ErrorProvider.Clear are safe only because every earlier check has
     ''' already passed. A check that carried on after a failure would have its error wiped.
     ''' </summary>
-    Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                          ByRef txtIntercoDesc As DrateTix.FMerge_TextBox, _
                          ByRef cboInvestingCo As DrateTix.FMerge_LookUp, _
                          ByRef cboAggregate As DrateTix.FMerge_LookUp, _
@@ -361,7 +361,7 @@ Partial Public Class clsMAdvIntercoEliminationSetup
     ''' the record's own row is left out. For a new record every existing row counts. The text is
     ''' trimmed before comparing.
     ''' </summary>
-    Private Function gf_Validate(ByRef txtIntercoDesc As DrateTix.FMerge_TextBox, _
+    Private Overloads Function gf_Validate(ByRef txtIntercoDesc As DrateTix.FMerge_TextBox, _
                                  ByRef sInterCoCode As String, _
                                  ByRef ErrorProvider As ErrorProvider) As Boolean
 
@@ -405,7 +405,7 @@ Partial Public Class clsMAdvIntercoEliminationSetup
     ''' Passes when at least one row has its "Select" cell ticked. An empty grid fails. intLoop2
     ''' works as a found flag: 1 once a ticked row is seen.
     ''' </summary>
-    Public Function gf_Validate(ByRef objDataGridView As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_Validate(ByRef objDataGridView As DrateTix.FMerge_DataGridViewEntry, _
                                 ByRef TabEntityCOASelection As System.Windows.Forms.TabControl, _
                                 ByRef sTabName As String, ByRef ErrorProvider As System.Windows.Forms.ErrorProvider) As Boolean
         Dim intLoop As Integer
@@ -449,7 +449,7 @@ Partial Public Class clsMAdvIntercoEliminationSetup
     ''' Fails when no tax rate category is chosen. Like gf_ValidateInvestingCo, it clears the
     ''' ErrorProvider before checking.
     ''' </summary>
-    Public Function gf_Validate(ByRef cboTaxRateCategory As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef cboTaxRateCategory As DrateTix.FMerge_LookUp, _
                                 ByRef ErrorProvider As ErrorProvider) As Boolean
         Try
             ErrorProvider.Clear()

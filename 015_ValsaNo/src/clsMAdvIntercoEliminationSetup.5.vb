@@ -13,7 +13,7 @@ Partial Public Class clsMAdvIntercoEliminationSetup
     ''' other value replaces that record. Every step runs in one transaction, and a failing step
     ''' rolls it back and returns False.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgDetailEntry As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgDetailEntry As FMerge_DataGridViewEntry, _
                                   ByRef dgCOAAll As FMerge_DataGridViewEntry, _
                                   ByRef dgCOAJournal As FMerge_DataGridViewEntry, _
                                   ByRef dgCOASelect As FMerge_DataGridViewEntry, _

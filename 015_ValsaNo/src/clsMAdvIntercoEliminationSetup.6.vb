@@ -164,7 +164,7 @@ Partial Public Class clsMAdvIntercoEliminationSetup
         End Try
     End Function
 
-    Private Function gf_RetrieveRecord(ByRef sFinCode As String) As String
+    Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String) As String
 
         Dim dsTemp As New DataSet
         Dim sSQL As String
@@ -191,7 +191,7 @@ Partial Public Class clsMAdvIntercoEliminationSetup
         End Try
     End Function
 
-    Public Function gf_DeleteRecord(ByRef sInterCoCode As String, ByRef bAll As Boolean, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_DeleteRecord(ByRef sInterCoCode As String, ByRef bAll As Boolean, ByRef sFormName As String) As Boolean
 
         Dim prmFinInterCoCode As SqlParameter
         Dim sSP As String

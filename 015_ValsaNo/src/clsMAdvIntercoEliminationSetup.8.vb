@@ -105,7 +105,7 @@ Partial Public Class clsMAdvIntercoEliminationSetup
     ''' <param name="dgDetailEntry">The Datagridview containing the entity headers</param>
     ''' <param name="dgEntityExclude">The Datagridview containing the excluded entity headers</param>
     ''' <returns>True/False.</returns>
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry _
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry _
                                             , ByRef dgEntityExclude As FMerge_DataGridViewEntry) As Boolean
         Dim i, j As Integer
         Try

@@ -59,7 +59,7 @@ Partial Public Class clsMInterCoDivMain
     ''' Every account lookup shares one SELECT against ListCOA. Only the level-one code filter
     ''' differs: '51', '59', '10' to '40', or '60' to '96' without '95'.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboAccDiv As FMerge_LookUp, ByRef cboAccDivIncome As FMerge_LookUp, ByRef cboAccNCI As FMerge_LookUp, ByRef cboAccAmtOwing As FMerge_LookUp, ByRef cboAccOtherPayable As FMerge_LookUp, ByRef cboAccAmtOwingBy As FMerge_LookUp, ByRef cboCFExtraDivPayAccOne As FMerge_LookUp, ByRef cboCFExtraDivPayAccTwo As FMerge_LookUp, ByRef cboCFExtraDivRecAccOne As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboAccDiv As FMerge_LookUp, ByRef cboAccDivIncome As FMerge_LookUp, ByRef cboAccNCI As FMerge_LookUp, ByRef cboAccAmtOwing As FMerge_LookUp, ByRef cboAccOtherPayable As FMerge_LookUp, ByRef cboAccAmtOwingBy As FMerge_LookUp, ByRef cboCFExtraDivPayAccOne As FMerge_LookUp, ByRef cboCFExtraDivPayAccTwo As FMerge_LookUp, ByRef cboCFExtraDivRecAccOne As FMerge_LookUp) As Boolean
 
         Dim strQuerry As String
         Dim strWhereCluase As String

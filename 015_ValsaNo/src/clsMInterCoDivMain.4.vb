@@ -15,7 +15,7 @@ Partial Public Class clsMInterCoDivMain
     ''' <summary>
     ''' Checks entity and then declare period. Neither failure switches tab.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboDeclarePeriod As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboDeclarePeriod As DrateTix.FMerge_LookUp) As Boolean
         Try
 
             Call ErrorProvider.Clear()
@@ -43,7 +43,7 @@ Partial Public Class clsMInterCoDivMain
     ''' <summary>
     ''' Adds the investing company and dividend account checks to the entity and period checks.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboInvestingCo As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboInvestingCo As DrateTix.FMerge_LookUp, _
     ByRef cboDeclarePeriod As DrateTix.FMerge_LookUp, ByRef tabInterCoDiv As TabControl, ByRef cboAccDiv As DrateTix.FMerge_LookUp) As Boolean
 
         Try
@@ -83,7 +83,7 @@ Partial Public Class clsMInterCoDivMain
     End Function
 
 
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboObj As DrateTix.FMerge_LookUp, ByRef blnEntity As Boolean) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboObj As DrateTix.FMerge_LookUp, ByRef blnEntity As Boolean) As Boolean
         Try
 
 
@@ -121,7 +121,7 @@ Partial Public Class clsMInterCoDivMain
     ''' Checks the proposed dividend and payable or receivable details. It runs the entity,
     ''' investing company and account checks first, then its own checks in tab order.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboInvestingCo As DrateTix.FMerge_LookUp, ByRef cboDeclarePeriod As DrateTix.FMerge_LookUp, ByRef tabInterCoDiv As TabControl, ByRef cboAccDiv As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboInvestingCo As DrateTix.FMerge_LookUp, ByRef cboDeclarePeriod As DrateTix.FMerge_LookUp, ByRef tabInterCoDiv As TabControl, ByRef cboAccDiv As DrateTix.FMerge_LookUp, _
                                 ByRef cboPercentageOfShareholding As DrateTix.FMerge_LookUp, ByRef cboAccDivIncome As DrateTix.FMerge_LookUp, ByRef cboAccNCI As DrateTix.FMerge_LookUp, ByRef txtTotalPropDiv As DrateTix.FMerge_NumberBox, _
                             ByRef txtExRate As DrateTix.FMerge_NumberBox, ByRef cboAccAmtOwing As DrateTix.FMerge_LookUp, ByRef cboAccOtherPayable As DrateTix.FMerge_LookUp, ByRef chkAmtOwing As CheckBox, ByRef chkOtherPayable As CheckBox, ByRef txtAmtOwing As DrateTix.FMerge_NumberBox, ByRef txtOtherPayable As DrateTix.FMerge_NumberBox) As Boolean
 
@@ -209,7 +209,7 @@ Partial Public Class clsMInterCoDivMain
     ''' <summary>
     ''' Checks that the shareholding percentage is present and lies between -100 and 100.
     ''' </summary>
-    Private Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboPercentageOfShareholding As DrateTix.FMerge_LookUp) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboPercentageOfShareholding As DrateTix.FMerge_LookUp) As Boolean
         Try
 
             gf_Validate = True
@@ -262,7 +262,7 @@ Partial Public Class clsMInterCoDivMain
     ''' so only one error shows at a time: code and description, uniqueness, accounts and amounts,
     ''' Generate, period locks, then the carry-forward settings.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDesc As DrateTix.FMerge_TextBox, ByRef sFinCode As String, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef txtAggregateCode2 As DrateTix.FMerge_TextBox, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboDeclarePeriod As DrateTix.FMerge_LookUp, ByRef cboAggregateCode As DrateTix.FMerge_LookUp, ByRef tabInterCoDiv As TabControl, ByRef cboAccAmtOwingBy As DrateTix.FMerge_LookUp,
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDesc As DrateTix.FMerge_TextBox, ByRef sFinCode As String, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef txtAggregateCode2 As DrateTix.FMerge_TextBox, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboDeclarePeriod As DrateTix.FMerge_LookUp, ByRef cboAggregateCode As DrateTix.FMerge_LookUp, ByRef tabInterCoDiv As TabControl, ByRef cboAccAmtOwingBy As DrateTix.FMerge_LookUp,
     ByRef txtAmtOwningBy As DrateTix.FMerge_NumberBox, ByRef chkInvCoCurRate As CheckBox, ByRef txtInvCoCurRate As DrateTix.FMerge_NumberBox, ByRef blnNeedGenerate As Boolean, ByRef btnGenerate As Button, ByRef chkDivPayment As System.Windows.Forms.CheckBox, ByRef cboDivPaymentPeriod As DrateTix.FMerge_LookUp, ByRef cboCFExtraDivPayIntEntHeader As DrateTix.FMerge_LookUp, ByRef cboCFExtraDivPayInvEntTranx As DrateTix.FMerge_LookUp, ByRef cboCFExtraDivPayNCIHeader As DrateTix.FMerge_LookUp, ByRef cboCFExtraDivPayNCITranx As DrateTix.FMerge_LookUp, ByRef cboCFExtraDivRecIntEntHeader As DrateTix.FMerge_LookUp, ByRef cboCFExtraDivRecInvEntTranx As DrateTix.FMerge_LookUp, ByRef chkCFExtraDivPayInvEntExRate As System.Windows.Forms.CheckBox, ByRef txtCFExtraDivPayInvEntExRate As DrateTix.FMerge_NumberBox, ByRef chkCFExtraDivPayNCIExRate As System.Windows.Forms.CheckBox, ByRef txtCFExtraDivPayNCIExRate As DrateTix.FMerge_NumberBox, ByRef chkCFExtraDivRecInvEntExRate As System.Windows.Forms.CheckBox, ByRef txtCFExtraDivRecInvEntExRate As DrateTix.FMerge_NumberBox) As Boolean
 
         Try
@@ -517,7 +517,7 @@ Partial Public Class clsMInterCoDivMain
     ''' transaction may be chosen. Only the three transaction lookups are checked, not the headers.
     ''' Failure shows a message box instead of marking a control, and no tab is switched.
     ''' </summary>
-    Public Function gf_Validate(ByRef chkDivPayment As System.Windows.Forms.CheckBox, ByRef cboCFExtraDivPayInvEntTranx As DrateTix.FMerge_LookUp, ByRef cboCFExtraDivPayNCITranx As DrateTix.FMerge_LookUp, ByRef cboCFExtraDivRecInvEntTranx As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef chkDivPayment As System.Windows.Forms.CheckBox, ByRef cboCFExtraDivPayInvEntTranx As DrateTix.FMerge_LookUp, ByRef cboCFExtraDivPayNCITranx As DrateTix.FMerge_LookUp, ByRef cboCFExtraDivRecInvEntTranx As DrateTix.FMerge_LookUp) As Boolean
         Try
             gf_Validate = True
             Dim blnChk As Boolean = True

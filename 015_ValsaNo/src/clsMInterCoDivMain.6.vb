@@ -310,7 +310,7 @@ Partial Public Class clsMInterCoDivMain
     ''' sExistingCode, which keeps its incoming value when no row matches or the query fails,
     ''' because exceptions are swallowed.
     ''' </summary>
-    Private Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sExistingCode As String) As Boolean
+    Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sExistingCode As String) As Boolean
         Try
             Dim dsResult As New DataSet
             Dim sSQLstmt As String
@@ -344,7 +344,7 @@ Partial Public Class clsMInterCoDivMain
     'Inputs:    sFinCode, blnAll and sFormName
     'Returns:   True when the record was deleted
     '********************************************************************************
-    Public Function gf_DeleteRecord(ByRef sFinCode As String, ByRef blnAll As Boolean, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, ByRef blnAll As Boolean, ByRef sFormName As String) As Boolean
         Try
             ' A code of "0" means there is nothing to delete. The function exits before any
             ' transaction starts and returns False.

@@ -10,7 +10,7 @@ Partial Public Class clsMInterCoDivMain : Inherits clsData
     ''' returns False only when an exception is thrown. If a query finds no rows, its controls keep
     ''' whatever they held before and the result is still True.
     ''' </summary>
-    Public Function gf_RetrieveRecord( _
+    Public Overloads Function gf_RetrieveRecord( _
                                     ByRef sFinCode As String, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDesc As DrateTix.FMerge_TextBox, _
                                     ByRef cboEntity As FMerge_LookUp, ByRef cboInvestingCo As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, _
                                     ByRef cboDeclareYear As FMerge_LookUp, ByRef cboDeclarePeriod As FMerge_LookUp, ByRef cboPercentageOfShareholding As DrateTix.FMerge_LookUp, _

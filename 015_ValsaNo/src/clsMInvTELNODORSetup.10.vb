@@ -11,7 +11,7 @@ Partial Public Class clsMInvTELNODORSetup
     ''' <param name="txtCode">Code TextBox of the particular form</param>
     ''' <param name="txtDesc">Description TextBox of the particular form</param>    
     ''' <returns>Boolean</returns>
-    Public Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef dgvTranx As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef dgvTranx As DrateTix.FMerge_DataGridViewEntry, _
                                       ByRef dgvSales As DrateTix.FMerge_DataGridViewEntry, ByRef dgvCost As DrateTix.FMerge_DataGridViewEntry, _
                                       ByRef dgvUnrealProf As DrateTix.FMerge_DataGridViewEntry, ByRef dgvDTA As DrateTix.FMerge_DataGridViewEntry, _
                                       ByRef cboSellingEntity As DrateTix.FMerge_LookUp, ByRef cboBuyingEntity As DrateTix.FMerge_LookUp, _

@@ -17,7 +17,7 @@ Partial Public Class clsMInvTELNODORSetup : Inherits FMergeBusiness.clsData
     ''' This overload sets up only the entity lookup, limited to entities that have history rows for
     ''' the current GroupId.
     ''' </summary>
-    Private Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp) As Boolean
+    Private Overloads Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp) As Boolean
         Try
 
             With cboEntity
@@ -39,7 +39,7 @@ Partial Public Class clsMInvTELNODORSetup : Inherits FMergeBusiness.clsData
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboSales As FMerge_LookUp, ByRef cboPurchaseOriCost As FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboSales As FMerge_LookUp, ByRef cboPurchaseOriCost As FMerge_LookUp, _
                                             ByRef cboUnrealProf As FMerge_LookUp, ByRef cboTaxRateCategory As FMerge_LookUp, _
                                             ByRef cboDeferTax As FMerge_LookUp, ByRef cboTaxExp As FMerge_LookUp, _
                                             ByRef cboTaxExpRealisation As FMerge_LookUp) As Boolean

@@ -14,7 +14,7 @@ Partial Public Class clsMInvTELNODORSetup
     ''' period chosen in cboPeriod onward, then moves every grid and year filter to the current
     ''' financial year. Exceptions are caught here and not passed on.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp _
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp _
                                      , ByRef dgvTranx As DrateTix.FMerge_DataGridViewEntry _
                                      , ByRef dgvSales As DrateTix.FMerge_DataGridViewEntry _
                                      , ByRef dgvCost As DrateTix.FMerge_DataGridViewEntry _

@@ -143,7 +143,7 @@ Partial Public Class clsMInvTELNODORSetup
     ''' failing control, and for account or amount fields it also switches to the tab that holds
     ''' them.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef txtCode As FMerge_TextBox, _
                                 ByRef txtDesc As FMerge_TextBox, _
                                 ByRef sFinCode As String, _
@@ -334,7 +334,7 @@ Partial Public Class clsMInvTELNODORSetup
     ''' Validates the six account lookups in order and stops at the first failure. Every one of them
     ''' sits on TabAccAmtSetup, so that tab is selected before returning False.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                             ByRef sFinCode As String, _
                                 ByRef cboSales As FMerge_LookUp, _
                                 ByRef cboPurchaseOriCost As FMerge_LookUp, _

@@ -16,7 +16,7 @@ Partial Public Class clsMInvTELNODORSetup
     ''Function  : Validate input data processing
     ''Pre-requisite: -
     ''Returns       : True or False
-    Private Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtObjext As FMerge_TextBox, ByRef sFinCode As String, ByRef iType As Integer) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtObjext As FMerge_TextBox, ByRef sFinCode As String, ByRef iType As Integer) As Boolean
         ' Rejects a code or description already used by another setup in the same group. A match
         ' returns False with the error set on the text box. iType 0 checks Code and any other
         ' value checks Description.
@@ -77,7 +77,7 @@ Partial Public Class clsMInvTELNODORSetup
     ''' <summary>
     ''' A lookup with blank text fails. blnEntity only picks which message is shown.
     ''' </summary>
-    Private Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboObj As FMerge_LookUp, ByRef blnEntity As Boolean) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboObj As FMerge_LookUp, ByRef blnEntity As Boolean) As Boolean
         Try
             ErrorProvider.Clear()
 
@@ -228,7 +228,7 @@ Partial Public Class clsMInvTELNODORSetup
     ''Function  : Save all data
     ''Pre-requisite: - call gf_**()
     ''Returns       : True or False
-    Public Function gf_SaveRecord(ByRef sFinCode As String, ByRef dgvTranx As FMerge_DataGridViewEntry, ByRef dgvSales As FMerge_DataGridViewEntry, ByRef dgvCost As FMerge_DataGridViewEntry, ByRef dgvUnrealProf As FMerge_DataGridViewEntry, ByRef dgvDTA As FMerge_DataGridViewEntry, ByRef cboSellingEntity As FMerge_LookUp, ByRef cboBuyingEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef txtCode As FMerge_TextBox, ByRef txtDesc As FMerge_TextBox, ByRef txtEstProjectValueBf As FMerge_NumberBox, ByRef txtAccProjectSalesBf As FMerge_NumberBox, ByRef txtEstProjectCostBf As FMerge_NumberBox, ByRef txtAccProjectCostBf As FMerge_NumberBox, ByRef cboSales As FMerge_LookUp, ByRef cboPurchaseOriCost As FMerge_LookUp, ByRef cboUnrealProf As FMerge_LookUp, ByRef txtUnrealProf As FMerge_NumberBox, ByRef txtUnrealProfReconBF As FMerge_NumberBox, ByRef cboTaxRateCategory As FMerge_LookUp, ByRef cboDeferTax As FMerge_LookUp, ByRef txtDeferTax As FMerge_NumberBox, ByRef cboTaxExp As FMerge_LookUp, ByRef cboInvestingCo As FMerge_LookUp, ByRef sFormName As String, ByRef chkLinkSetup As CheckBox, ByRef cboLinkSetup As FMerge_LookUp, ByRef cboTaxExpRealisation As FMerge_LookUp, ByRef dtblDisp As DataTable, ByRef chkCompleted As CheckBox) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef dgvTranx As FMerge_DataGridViewEntry, ByRef dgvSales As FMerge_DataGridViewEntry, ByRef dgvCost As FMerge_DataGridViewEntry, ByRef dgvUnrealProf As FMerge_DataGridViewEntry, ByRef dgvDTA As FMerge_DataGridViewEntry, ByRef cboSellingEntity As FMerge_LookUp, ByRef cboBuyingEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef txtCode As FMerge_TextBox, ByRef txtDesc As FMerge_TextBox, ByRef txtEstProjectValueBf As FMerge_NumberBox, ByRef txtAccProjectSalesBf As FMerge_NumberBox, ByRef txtEstProjectCostBf As FMerge_NumberBox, ByRef txtAccProjectCostBf As FMerge_NumberBox, ByRef cboSales As FMerge_LookUp, ByRef cboPurchaseOriCost As FMerge_LookUp, ByRef cboUnrealProf As FMerge_LookUp, ByRef txtUnrealProf As FMerge_NumberBox, ByRef txtUnrealProfReconBF As FMerge_NumberBox, ByRef cboTaxRateCategory As FMerge_LookUp, ByRef cboDeferTax As FMerge_LookUp, ByRef txtDeferTax As FMerge_NumberBox, ByRef cboTaxExp As FMerge_LookUp, ByRef cboInvestingCo As FMerge_LookUp, ByRef sFormName As String, ByRef chkLinkSetup As CheckBox, ByRef cboLinkSetup As FMerge_LookUp, ByRef cboTaxExpRealisation As FMerge_LookUp, ByRef dtblDisp As DataTable, ByRef chkCompleted As CheckBox) As Boolean
 
         ' Every save step runs in one transaction. The first step that fails rolls everything
         ' back, and the function returns False, because the exits leave the name unassigned.

@@ -61,7 +61,7 @@ Partial Public Class clsMInvTELNODORSetup
     End Function
 
 #End Region
-    Private Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sExistingCode As String) As Boolean
+    Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sExistingCode As String) As Boolean
         Try
             Dim sQuery As String
             Dim dsTemp As New DataSet
@@ -98,7 +98,7 @@ Partial Public Class clsMInvTELNODORSetup
     ' Function:gf_DeleteRecord
     ' Purpose :Deletes a record from the main table and detail table
     '''''''''''''''''''''''''''''''''''''''''
-    Public Function gf_DeleteRecord(ByRef sFinCode As String, ByRef blnAll As Boolean, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, ByRef blnAll As Boolean, ByRef sFormName As String) As Boolean
         Try
             ' "0" marks no saved record. The method leaves without touching the database and
             ' returns False.

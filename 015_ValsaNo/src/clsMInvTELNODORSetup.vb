@@ -43,7 +43,7 @@ Partial Public Class clsMInvTELNODORSetup
 
 #Region "Class specific function"
 
-    Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext,
+    Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext,
                               ByRef dgvTranx As DrateTix.FMerge_DataGridViewEntry, ByRef dgvSales As DrateTix.FMerge_DataGridViewEntry,
                               ByRef dgvCost As DrateTix.FMerge_DataGridViewEntry, ByRef dgvUnrealProf As DrateTix.FMerge_DataGridViewEntry,
                               ByRef dgvDTA As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp,

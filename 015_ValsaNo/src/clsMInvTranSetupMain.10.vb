@@ -15,7 +15,7 @@ Partial Public Class clsMInvTranSetupMain
     ''' This fills the screen and the ByRef tables and totals from one saved transfer setup. It
     ''' returns True when every step ran, and False after reporting any exception.
     ''' </summary>
-    Public Function gf_RetrieveRecord( _
+    Public Overloads Function gf_RetrieveRecord( _
    ByRef sFinCode As String, _
    ByRef dgvJournalEntry As DrateTix.FMerge_DataGridViewEntry, _
    ByRef cboSellingEntity As DrateTix.FMerge_LookUp, _

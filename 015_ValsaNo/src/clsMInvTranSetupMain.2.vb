@@ -8,7 +8,7 @@ Partial Public Class clsMInvTranSetupMain
     ''' Points the entity drop-down at entities that have history rows for the current group. The
     ''' user picks by description.
     ''' </summary>
-    Private Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp) As Boolean
+    Private Overloads Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp) As Boolean
         Try
             With cboEntity
                 .ConnectionString = clsConnection.strConnection
@@ -63,7 +63,7 @@ Partial Public Class clsMInvTranSetupMain
     ''' the P&amp;L range. Only cboTaxExpRealisation may be Nothing. A Nothing anywhere else raises
     ''' inside the Try, and every list after it stays unset.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef iType As Int32, ByRef cboSales As FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef iType As Int32, ByRef cboSales As FMerge_LookUp, _
                                      ByRef cboPurchaseOriCost As FMerge_LookUp, ByRef cboOriAccDepn As FMerge_LookUp, _
                                      ByRef cboUnrealProf As FMerge_LookUp, ByRef cboTaxRateCategory As FMerge_LookUp, _
                                      ByRef cboDeferTax As FMerge_LookUp, ByRef cboTaxExp As FMerge_LookUp, _

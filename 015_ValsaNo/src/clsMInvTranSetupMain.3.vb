@@ -8,7 +8,7 @@ Partial Public Class clsMInvTranSetupMain
     ''' credit and variance boxes. A line is added only when its lookup has a Fin_COA_Code and its
     ''' amount is non-zero.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvJournalEntry As DrateTix.FMerge_DataGridViewEntry, ByRef rbtnInvToPPE As System.Windows.Forms.RadioButton _
+    Public Overloads Function gf_IntializeForm(ByRef dgvJournalEntry As DrateTix.FMerge_DataGridViewEntry, ByRef rbtnInvToPPE As System.Windows.Forms.RadioButton _
                                      , ByRef cboSales As DrateTix.FMerge_LookUp, ByRef txtSalesDisposalProceed As DrateTix.FMerge_NumberBox, ByRef cboPurchaseOriCost As DrateTix.FMerge_LookUp, ByRef txtPurchaseOriCost As DrateTix.FMerge_NumberBox _
                                      , ByRef cboUnrealProf As DrateTix.FMerge_LookUp, ByRef txtUnrealProf As DrateTix.FMerge_NumberBox, ByRef cboOriAccDepn As DrateTix.FMerge_LookUp, ByRef txtOriAccDepn As DrateTix.FMerge_NumberBox _
                                      , ByRef cboTaxRateCategory As DrateTix.FMerge_LookUp, ByRef txtTaxRateCategory As DrateTix.FMerge_NumberBox, ByRef cboDeferTax As DrateTix.FMerge_LookUp, ByRef txtDeferTax As DrateTix.FMerge_NumberBox, ByRef cboTaxExp As DrateTix.FMerge_LookUp _

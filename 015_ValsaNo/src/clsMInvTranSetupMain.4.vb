@@ -76,7 +76,7 @@ Partial Public Class clsMInvTranSetupMain
     End Function
 #End Region
 #Region "Initialize the Form"
-    Public Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef dgvDispSchedule As DrateTix.FMerge_DataGridViewEntry, ByRef dtDispSchedule As DataTable) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef dgvDispSchedule As DrateTix.FMerge_DataGridViewEntry, ByRef dtDispSchedule As DataTable) As Boolean
         Try
             Dim dsTemp As DataSet = New DataSet
             Dim xSQL As String

@@ -11,7 +11,7 @@ Partial Public Class clsMInvTranSetupMain
     ''' ErrorProvider before it runs, so only one error is shown at a time. The order decides which
     ''' field and which tab the user sees first.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDesc As DrateTix.FMerge_TextBox, ByRef sFinCode As String, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboSellingEntity As DrateTix.FMerge_LookUp, ByRef cboBuyingEntity As DrateTix.FMerge_LookUp, ByRef rbtnInvToPPE As System.Windows.Forms.RadioButton, ByRef cboSales As DrateTix.FMerge_LookUp, ByRef cboPurchaseOriCost As DrateTix.FMerge_LookUp, ByRef cboOriAccDepn As DrateTix.FMerge_LookUp, ByRef cboUnrealProf As DrateTix.FMerge_LookUp, ByRef txtUnrealProf As DrateTix.FMerge_NumberBox, ByRef cboTaxRateCategory As DrateTix.FMerge_LookUp, ByRef cboDeferTax As DrateTix.FMerge_LookUp, ByRef cboTaxExp As DrateTix.FMerge_LookUp, ByRef cboDepn As DrateTix.FMerge_LookUp, ByRef cboAccDepn As DrateTix.FMerge_LookUp, ByRef txtTotalDebit As DrateTix.FMerge_NumberBox, ByRef txtTotalCredit As DrateTix.FMerge_NumberBox, ByRef txtVariance As DrateTix.FMerge_NumberBox, ByRef txtRemainUsefulLife As DrateTix.FMerge_NumberBox, ByRef tabAdvanceInterco As System.Windows.Forms.TabControl, ByRef cboInvestingCo As DrateTix.FMerge_LookUp, ByRef cboTaxExpRealisation As DrateTix.FMerge_LookUp, ByRef blnTransactionSave As Boolean, ByRef cboRevisePeriod As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDesc As DrateTix.FMerge_TextBox, ByRef sFinCode As String, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboSellingEntity As DrateTix.FMerge_LookUp, ByRef cboBuyingEntity As DrateTix.FMerge_LookUp, ByRef rbtnInvToPPE As System.Windows.Forms.RadioButton, ByRef cboSales As DrateTix.FMerge_LookUp, ByRef cboPurchaseOriCost As DrateTix.FMerge_LookUp, ByRef cboOriAccDepn As DrateTix.FMerge_LookUp, ByRef cboUnrealProf As DrateTix.FMerge_LookUp, ByRef txtUnrealProf As DrateTix.FMerge_NumberBox, ByRef cboTaxRateCategory As DrateTix.FMerge_LookUp, ByRef cboDeferTax As DrateTix.FMerge_LookUp, ByRef cboTaxExp As DrateTix.FMerge_LookUp, ByRef cboDepn As DrateTix.FMerge_LookUp, ByRef cboAccDepn As DrateTix.FMerge_LookUp, ByRef txtTotalDebit As DrateTix.FMerge_NumberBox, ByRef txtTotalCredit As DrateTix.FMerge_NumberBox, ByRef txtVariance As DrateTix.FMerge_NumberBox, ByRef txtRemainUsefulLife As DrateTix.FMerge_NumberBox, ByRef tabAdvanceInterco As System.Windows.Forms.TabControl, ByRef cboInvestingCo As DrateTix.FMerge_LookUp, ByRef cboTaxExpRealisation As DrateTix.FMerge_LookUp, ByRef blnTransactionSave As Boolean, ByRef cboRevisePeriod As DrateTix.FMerge_LookUp) As Boolean
         Dim iType As Integer
         Try
             ErrorProvider.Clear()
@@ -142,7 +142,7 @@ Partial Public Class clsMInvTranSetupMain
     ''' Checks the account lookups and the journal amounts. It stops at the first blank or invalid
     ''' field and switches to the tab that holds that field.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef sFinCode As String, ByRef rbtnInvToPPE As System.Windows.Forms.RadioButton, ByRef cboSales As DrateTix.FMerge_LookUp, ByRef cboPurchaseOriCost As DrateTix.FMerge_LookUp, ByRef cboOriAccDepn As DrateTix.FMerge_LookUp, ByRef cboUnrealProf As DrateTix.FMerge_LookUp, ByRef txtUnrealProf As DrateTix.FMerge_NumberBox, ByRef cboDeferTax As DrateTix.FMerge_LookUp, ByRef cboTaxExp As DrateTix.FMerge_LookUp, ByRef cboDepn As DrateTix.FMerge_LookUp, ByRef cboAccDepn As DrateTix.FMerge_LookUp, ByRef txtTotalDebit As DrateTix.FMerge_NumberBox, ByRef txtTotalCredit As DrateTix.FMerge_NumberBox, ByRef txtVariance As DrateTix.FMerge_NumberBox, ByRef tabAdvanceInterco As System.Windows.Forms.TabControl, ByRef blnFromEditAdjForm As Boolean, ByRef cboTaxExpRealisation As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef sFinCode As String, ByRef rbtnInvToPPE As System.Windows.Forms.RadioButton, ByRef cboSales As DrateTix.FMerge_LookUp, ByRef cboPurchaseOriCost As DrateTix.FMerge_LookUp, ByRef cboOriAccDepn As DrateTix.FMerge_LookUp, ByRef cboUnrealProf As DrateTix.FMerge_LookUp, ByRef txtUnrealProf As DrateTix.FMerge_NumberBox, ByRef cboDeferTax As DrateTix.FMerge_LookUp, ByRef cboTaxExp As DrateTix.FMerge_LookUp, ByRef cboDepn As DrateTix.FMerge_LookUp, ByRef cboAccDepn As DrateTix.FMerge_LookUp, ByRef txtTotalDebit As DrateTix.FMerge_NumberBox, ByRef txtTotalCredit As DrateTix.FMerge_NumberBox, ByRef txtVariance As DrateTix.FMerge_NumberBox, ByRef tabAdvanceInterco As System.Windows.Forms.TabControl, ByRef blnFromEditAdjForm As Boolean, ByRef cboTaxExpRealisation As DrateTix.FMerge_LookUp) As Boolean
 
         Try
             ErrorProvider.Clear()
@@ -255,7 +255,7 @@ Partial Public Class clsMInvTranSetupMain
     ''' description (any other iType). It returns False on a match and also on any error, so a
     ''' failed lookup blocks the save the same way a duplicate does.
     ''' </summary>
-    Private Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtObjext As DrateTix.FMerge_TextBox, ByRef sFinCode As String, ByRef iType As Integer) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtObjext As DrateTix.FMerge_TextBox, ByRef sFinCode As String, ByRef iType As Integer) As Boolean
 
         Dim ds As DataSet
         Dim dt As DataTable
@@ -317,7 +317,7 @@ Partial Public Class clsMInvTranSetupMain
 
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboObj As DrateTix.FMerge_LookUp, ByRef blnEntity As Boolean) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboObj As DrateTix.FMerge_LookUp, ByRef blnEntity As Boolean) As Boolean
         Try
             Dim strError As String
             ErrorProvider.Clear()

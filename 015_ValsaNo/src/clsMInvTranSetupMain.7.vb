@@ -15,7 +15,7 @@ Partial Public Class clsMInvTranSetupMain
     ''' the transaction is then rolled back. Exit Function leaves the result at its default, False,
     ''' so the caller sees a failed save. Only a full commit returns True.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef sFinCode As String, ByRef dgvJournalEntry As FMerge_DataGridViewEntry,
+    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef dgvJournalEntry As FMerge_DataGridViewEntry,
                                   ByRef cboSellingEntity As FMerge_LookUp, ByRef cboBuyingEntity As FMerge_LookUp,
                                   ByRef cboPeriod As FMerge_LookUp, ByRef txtCode As FMerge_TextBox, ByRef txtDesc As FMerge_TextBox,
                                   ByRef rbtnInvToPPE As System.Windows.Forms.RadioButton, ByRef cboSales As FMerge_LookUp,

@@ -170,7 +170,7 @@ Partial Public Class clsMInvTranSetupMain
     ''' Returns the stored Code and TransactionType of a setup for the audit trail. If no row is
     ''' found, both outputs keep the values passed in.
     ''' </summary>
-    Private Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sExistingCode As String, ByRef sExistingTrxType As String) As Boolean
+    Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sExistingCode As String, ByRef sExistingTrxType As String) As Boolean
         Try
             Dim sSQL As String
             Dim dtSet As New Data.DataSet
@@ -196,7 +196,7 @@ Partial Public Class clsMInvTranSetupMain
     End Function
 
 #Region "Retrieve Record"
-    Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sFinPeriodCode As String, ByRef sTaxRateCategory As String, ByRef txtTaxRateCategory As DrateTix.FMerge_NumberBox, ByRef blnTransactionSave As Boolean) As Boolean
+    Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sFinPeriodCode As String, ByRef sTaxRateCategory As String, ByRef txtTaxRateCategory As DrateTix.FMerge_NumberBox, ByRef blnTransactionSave As Boolean) As Boolean
         Try
             ' The rate is looked up only for a new setup or right after a save. Otherwise the box
             ' keeps its current text.
@@ -237,7 +237,7 @@ Partial Public Class clsMInvTranSetupMain
     ''' <summary>
     ''' A code of "0" returns False without deleting anything.
     ''' </summary>
-    Function gf_DeleteRecord(ByRef sFinCode As String, ByRef blnAll As Boolean, ByRef sFormName As String) As Boolean
+    Overloads Function gf_DeleteRecord(ByRef sFinCode As String, ByRef blnAll As Boolean, ByRef sFormName As String) As Boolean
         Try
             If sFinCode = "0" Then Exit Function
 

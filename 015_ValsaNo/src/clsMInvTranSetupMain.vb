@@ -375,7 +375,7 @@ Partial Public Class clsMInvTranSetupMain
     ''' Rebuilds the journal entry grid with six fixed columns, all read-only. Exceptions are
     ''' swallowed. Code and Description both carry the Fin_COA_Code tag.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvJournalEntry As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvJournalEntry As DrateTix.FMerge_DataGridViewEntry) As Boolean
 
         Try
             With dgvJournalEntry

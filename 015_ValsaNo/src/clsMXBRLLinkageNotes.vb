@@ -41,7 +41,7 @@ Public Class clsMXBRLLinkageNotes
 #End Region
 
 #Region " Form Procedures"
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef cboObreRixSource As DrateTix.FMerge_LookUp, ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef cboXBRLSet As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef cboObreRixSource As DrateTix.FMerge_LookUp, ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef cboXBRLSet As DrateTix.FMerge_LookUp, _
                                 ByRef cboNature As DrateTix.FMerge_LookUp, ByRef dgvItem As DrateTix.FMerge_DataGridViewEntry, ByRef cboValueType As DrateTix.FMerge_LookUp, ByRef dgvCategory As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Dim ds As DataSet
         Dim sSql As String
@@ -401,7 +401,7 @@ Public Class clsMXBRLLinkageNotes
 
 #Region "Validation Procedures"
     '@ Validation Procedures.
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDesc As DrateTix.FMerge_TextBox, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDesc As DrateTix.FMerge_TextBox, _
                                 ByRef sFinCode As String, ByRef cboObreRixSource As DrateTix.FMerge_LookUp, ByRef tabXBRL As TabControl, _
                                 ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef cboXBRLSet As DrateTix.FMerge_LookUp, ByRef cboNTFSMainCat As DrateTix.FMerge_LookUp, _
                                 ByRef cboNTFSSubCat As DrateTix.FMerge_LookUp, ByRef chkDisableXBRLCat As System.Windows.Forms.CheckBox, ByRef cboXBRLWorksheet As DrateTix.FMerge_LookUp, _
@@ -589,7 +589,7 @@ Public Class clsMXBRLLinkageNotes
 
 #Region "Save Procedure"
     '@ Save Procedure XBRL Linkage & XBRL Linkage - Extra
-    Public Function gf_SaveRecord(ByRef sFinCode As String, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDesc As DrateTix.FMerge_TextBox, _
+    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDesc As DrateTix.FMerge_TextBox, _
                         ByRef cboObreRixSource As DrateTix.FMerge_LookUp, ByRef cboTemplate As DrateTix.FMerge_LookUp, _
                         ByRef cboNTFSSubCat As DrateTix.FMerge_LookUp, ByRef chkDisableXBRLCat As CheckBox, ByRef cboXBRLCategory As DrateTix.FMerge_LookUp, _
                         ByRef cboNTFSSubTranxFrom As DrateTix.FMerge_LookUp, ByRef cboNTFSSubTranxTo As DrateTix.FMerge_LookUp, _
@@ -772,7 +772,7 @@ Public Class clsMXBRLLinkageNotes
     End Function
 
     '@ Retrieve Record Details XBRL Linkage & XBRL Linkage - Extra
-    Public Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDesc As DrateTix.FMerge_TextBox, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDesc As DrateTix.FMerge_TextBox, _
                                         ByRef cboObreRixSource As DrateTix.FMerge_LookUp, ByRef cboTemplate As DrateTix.FMerge_LookUp, ByRef cboXBRLSet As DrateTix.FMerge_LookUp, _
                                         ByRef cboNTFSMainCat As DrateTix.FMerge_LookUp, ByRef cboNTFSSubCat As DrateTix.FMerge_LookUp, ByRef chkDisableXBRLCat As System.Windows.Forms.CheckBox, _
                                         ByRef cboXBRLWorksheet As DrateTix.FMerge_LookUp, ByRef cboXBRLCategory As DrateTix.FMerge_LookUp, _

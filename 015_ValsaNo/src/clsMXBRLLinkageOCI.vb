@@ -40,7 +40,7 @@ Public Class clsMXBRLLinkageOCI
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, _
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, _
                                      ByRef cboObreRixSource As DrateTix.FMerge_LookUp, _
                                      ByRef cboTransType As DrateTix.FMerge_LookUp, _
                                      ByRef cboXBRLSet As DrateTix.FMerge_LookUp, _
@@ -183,7 +183,7 @@ Public Class clsMXBRLLinkageOCI
     ''' shown. The order is shared code and name, source, transaction type, XBRL set, OCI range,
     ''' section and item, value type, then the exception grid.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef txtCode As DrateTix.FMerge_TextBox, _
                                 ByRef txtDesc As DrateTix.FMerge_TextBox, _
                                 ByRef sFinCode As String, _
@@ -353,7 +353,7 @@ Public Class clsMXBRLLinkageOCI
     ''' failing step rolls back, so an edit never leaves the old link deleted without its
     ''' replacement. An empty sFinCode means a new record and skips the delete.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef sFinCode As String, _
+    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, _
                                   ByRef txtCode As DrateTix.FMerge_TextBox, _
                                   ByRef txtDesc As DrateTix.FMerge_TextBox, _
                                   ByRef cboObreRixSource As DrateTix.FMerge_LookUp, _
@@ -469,7 +469,7 @@ Public Class clsMXBRLLinkageOCI
         End Try
     End Function
 
-    Public Function gf_RetrieveRecord(ByRef sFinCode As String, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, _
                                       ByRef txtCode As DrateTix.FMerge_TextBox, _
                                       ByRef txtDesc As DrateTix.FMerge_TextBox, _
                                       ByRef cboObreRixSource As DrateTix.FMerge_LookUp, _

@@ -51,7 +51,7 @@ Public Class clsMXBRLLinkageSOCIE
     ''' <summary>
     ''' This function is to initialize the control
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridView_Ext, _
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridView_Ext, _
                                      ByRef cboObreRixSource As FMerge_LookUp, _
                                      ByRef cboTransType As FMerge_LookUp, _
                                      ByRef cboXBRLSet As FMerge_LookUp, _
@@ -259,7 +259,7 @@ Public Class clsMXBRLLinkageSOCIE
     ''' selecting the tab that holds it. The common, XBRL set, worksheet, section/item, value type
     ''' and grid checks are delegated to the COA and Notes helpers.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef txtCode As FMerge_TextBox, _
                                 ByRef txtDesc As FMerge_TextBox, _
                                 ByRef sFinCode As String, _
@@ -477,7 +477,7 @@ Public Class clsMXBRLLinkageSOCIE
     ''' lintFinCode as filled by the common save, not by sFinCode, so keep the common save ahead of
     ''' every child save.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef sFinCode As String, _
+    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, _
                                   ByRef txtCode As FMerge_TextBox, _
                                   ByRef txtDesc As FMerge_TextBox, _
                                   ByRef cboObreRixSource As FMerge_LookUp, _
@@ -647,7 +647,7 @@ Public Class clsMXBRLLinkageSOCIE
     ''' before sub category, worksheet before category, main transaction before From/To), because
     ''' the child lists build their filters from the parent's current value.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sFinCode As String, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, _
                                 ByRef txtCode As FMerge_TextBox, _
                                 ByRef txtDesc As FMerge_TextBox, _
                                 ByRef cboObreRixSource As FMerge_LookUp, _

@@ -34,7 +34,7 @@ Public Class clsOtherProfile
 
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtCurrentYear As FMerge_TextBox, ByRef txtGroupName As FMerge_TextBox, ByRef cboMI As FMerge_LookUp, ByRef cboForex As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtCurrentYear As FMerge_TextBox, ByRef txtGroupName As FMerge_TextBox, ByRef cboMI As FMerge_LookUp, ByRef cboForex As FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
 
@@ -53,7 +53,7 @@ Public Class clsOtherProfile
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef txtCurrentYear As FMerge_TextBox, ByRef txtGroupName As FMerge_TextBox, ByRef cboMI As FMerge_LookUp, ByRef cboForex As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef txtCurrentYear As FMerge_TextBox, ByRef txtGroupName As FMerge_TextBox, ByRef cboMI As FMerge_LookUp, ByRef cboForex As FMerge_LookUp) As Boolean
         Try
             ' Both pick-lists use the same subcategory query for the current group and show the
             ' Description column.
@@ -105,7 +105,7 @@ Public Class clsOtherProfile
         End Try
     End Function
 
-    Public Function gf_SaveRecord(ByRef txtCurrentYear As FMerge_TextBox, ByRef txtGroupName As FMerge_TextBox, ByRef cboMI As FMerge_LookUp, ByRef cboForex As FMerge_LookUp, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef txtCurrentYear As FMerge_TextBox, ByRef txtGroupName As FMerge_TextBox, ByRef cboMI As FMerge_LookUp, ByRef cboForex As FMerge_LookUp, ByRef sFormName As String) As Boolean
         Try
             gf_SaveRecord = True
             Dim sStoredProName As String

@@ -37,7 +37,7 @@ Public Class clsRptAdvIntercoDetails
     ''' "42|No" and "42|Yes", and the suffix keeps the two tables apart. The report methods split on
     ''' "|" to get the code and the reference flag back.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboEnntity As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As System.Windows.Forms.Label, ByRef cboType As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboEnntity As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As System.Windows.Forms.Label, ByRef cboType As DrateTix.FMerge_LookUp) As Boolean
         Try
             pgTransactionYearType = FMergeBusiness.clsData.TransactionYearType
             With cboEnntity
@@ -83,7 +83,7 @@ Public Class clsRptAdvIntercoDetails
     ''' Fills the level list from system parameters and preselects ParameterID "1". The report
     ''' methods treat that value as the summary level.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboLevel As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboLevel As DrateTix.FMerge_LookUp) As Boolean
         Try
             With cboLevel
                 .ConnectionString = FMergeBusiness.clsConnection.strConnection
@@ -250,7 +250,7 @@ Public Class clsRptAdvIntercoDetails
     ''' threshold. It clears earlier marks and stops at the first empty field. The result starts as
     ''' True.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
                                         ByRef cboType As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                         ByRef chkShowAll As System.Windows.Forms.CheckBox, ByRef numTracehold As DrateTix.FMerge_NumberBox) As Boolean
         Try

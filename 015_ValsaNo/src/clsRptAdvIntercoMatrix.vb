@@ -32,7 +32,7 @@ Public Class clsRptAdvIntercoMatrix
     ''' Limits the type lookup to the current group's elimination types, sorted by description, and
     ''' fills the period list. The label shows the transaction year type read here.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As System.Windows.Forms.Label, ByRef cboType As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As System.Windows.Forms.Label, ByRef cboType As DrateTix.FMerge_LookUp) As Boolean
         Try
             pgTransactionYearType = FMergeBusiness.clsData.TransactionYearType
             With cboType
@@ -115,7 +115,7 @@ Public Class clsRptAdvIntercoMatrix
     ''' marked and the function returns False. The result starts as True, so passing both checks
     ''' needs no later assignment.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboType As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboType As DrateTix.FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             gf_Validate = True

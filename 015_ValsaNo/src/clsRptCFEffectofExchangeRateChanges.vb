@@ -61,7 +61,7 @@ Public Class clsRptCFEffectofExchangeRateChanges
     ''' <summary>
     ''' Returns True only when period, group or entity, location and file name are all filled.
     ''' </summary>
-    Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
         ByRef cboFromPeriod As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, _
         ByRef cboEntity As FMerge_LookUp, ByRef txtLocation As FMerge_TextBox, ByRef txtFileName As System.Windows.Forms.TextBox) As Boolean
 

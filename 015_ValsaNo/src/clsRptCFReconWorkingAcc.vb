@@ -44,7 +44,7 @@ Public Class clsRptCFReconWorkingAcc
     ''' selection can be seen but not changed. If any step throws, the error handler runs and the
     ''' function returns False.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef txtReportTitle As System.Windows.Forms.TextBox, _
+    Public Overloads Function gf_IntializeForm(ByRef txtReportTitle As System.Windows.Forms.TextBox, _
                                      ByRef sReportTitle As String, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sPeriodCode As String, ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                      ByRef sGroupCode As String, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef sEntityCode As String) As Boolean
         Try

@@ -44,7 +44,7 @@ Public Class clsRptCFReconWorkingSOCFActivity
     ''' InterCo flags, and then disables every control. If any step throws, the error handler runs
     ''' and the function returns False.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef sReportType As String, ByRef txtReportTitle As System.Windows.Forms.TextBox, _
+    Public Overloads Function gf_IntializeForm(ByRef sReportType As String, ByRef txtReportTitle As System.Windows.Forms.TextBox, _
                                      ByRef sReportTitle As String, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sPeriodCode As String, ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                      ByRef sGroupCode As String, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef sEntityCode As String, _
                                      ByRef blnCFInterCo1 As Boolean, ByRef blnCFInterCo2 As Boolean, ByRef blnCFInterCo3 As Boolean, ByVal blnCFInterCo4 As Boolean, _

@@ -52,7 +52,7 @@ Public Class clsRptCFWizardReconciliationSupporting
     ''' Checks only that the export location is non-blank after trimming. On failure it marks the
     ''' box and moves focus to it. An exception also returns False.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtLocation As FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtLocation As FMerge_TextBox) As Boolean
 
         Try
 

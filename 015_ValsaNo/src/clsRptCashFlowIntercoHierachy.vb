@@ -39,7 +39,7 @@ Public Class clsRptCashFlowIntercoHierachy
 #End Region
 
 #Region "Overload thủ tục "
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
         Try
             pgTransactionCashFlowYearType = CashFlowTransactionYearType
             FMergeBusiness.clsExtended.gf_retrieveCashFlowLookUpPeriod(cboFromPeriod, "")
@@ -50,7 +50,7 @@ Public Class clsRptCashFlowIntercoHierachy
     End Function
 
 
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromPeriod As FMerge_LookUp) As Boolean
         Try
             ' Clears any marker left by an earlier check, so only the current result is shown.
             ErrorProvider.Clear()

@@ -78,7 +78,7 @@ Public Class clsRptCompareRptBatch : Inherits clsData
 
 #Region "Custom Procedure/Function"
     'To Initiliaze form's control(s) and its related data.
-    Public Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                      ByRef lblPeriod As Label, _
                                      ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                      ByRef dgvVersion As DrateTix.FMerge_DataGridViewEntry) As Boolean
@@ -110,7 +110,7 @@ Public Class clsRptCompareRptBatch : Inherits clsData
         End Try
     End Function
     'To Initiliaze form's control(s) and its related data.
-    Public Function gf_IntializeForm(ByRef dgvVersion As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvVersion As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
             Dim intCnt As Integer
             Dim ds As New DataSet
@@ -181,7 +181,7 @@ Public Class clsRptCompareRptBatch : Inherits clsData
     End Function
 
     'Data validation
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider _
                                 , ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry _
                                 , ByRef cboBatch As DrateTix.FMerge_LookUp _
                                 , ByRef cboPeriod As DrateTix.FMerge_LookUp _
@@ -279,7 +279,7 @@ Public Class clsRptCompareRptBatch : Inherits clsData
     End Function
 
     'Save Record
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry _
                                   , ByRef strBatchName As String _
                                   , ByRef txtLocation As DrateTix.FMerge_TextBox _
                                   , ByRef sFormName As String _
@@ -460,7 +460,7 @@ Public Class clsRptCompareRptBatch : Inherits clsData
     End Function
 
     'Retrieve record from database
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry _
                                     , ByRef cboBatch As DrateTix.FMerge_LookUp _
                                     , ByRef txtLocation As DrateTix.FMerge_TextBox _
                                     , ByRef chkAll As CheckBox _

@@ -55,7 +55,7 @@ Public Class clsRptCompareVarRptBatch
     End Function
     Public Overrides Function gf_Validate() As Boolean
     End Function
-    Public Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboVersion As FMerge_LookUp, ByRef cboBatch As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboVersion As FMerge_LookUp, ByRef cboBatch As FMerge_LookUp) As Boolean
         Try
             ' The transaction year type serves as the period label and is kept for the form.
             pgTransactionYearType = FMergeBusiness.clsData.TransactionYearType
@@ -86,7 +86,7 @@ Public Class clsRptCompareVarRptBatch
     ''' export. Checks run in order and stop at the first failure, so only one error is shown at a
     ''' time.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboVersion As FMerge_LookUp, ByRef txtLocation As FMerge_TextBox, Optional ByVal sType As String = "Save") As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboVersion As FMerge_LookUp, ByRef txtLocation As FMerge_TextBox, Optional ByVal sType As String = "Save") As Boolean
         Dim iCount As Integer
         Dim iRow As Integer
 
@@ -159,7 +159,7 @@ Public Class clsRptCompareVarRptBatch
     ''' Replaces the named batch in one transaction: audit, delete, audit, insert main, insert one
     ''' detail row per selected grid row. Any failure rolls back everything.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef strBatchName As String, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef strBatchName As String, _
                                     ByRef txtLocation As FMerge_TextBox, ByRef sFormName As String, ByRef cboVersion As FMerge_LookUp, ByRef chkHideCOAAmt As CheckBox, ByRef chkHideVar As CheckBox, ByRef chkHideNetVar As CheckBox) As Boolean
         Dim paramGroupCode As New Data.SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
         Dim paramBatchName As New Data.SqlClient.SqlParameter("@BatchName", SqlDbType.NVarChar, 255)
@@ -314,7 +314,7 @@ Public Class clsRptCompareVarRptBatch
     ''' was found. This path never sets the result, so it returns False, and exceptions are
     ''' swallowed.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef txtLocation As FMerge_TextBox, ByRef chkAll As CheckBox, ByRef sFormName As String, ByRef cboVersion As FMerge_LookUp, ByRef chkHideCOAAmt As CheckBox, ByRef chkHideVar As CheckBox, ByRef chkHideNetVar As CheckBox, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef txtLocation As FMerge_TextBox, ByRef chkAll As CheckBox, ByRef sFormName As String, ByRef cboVersion As FMerge_LookUp, ByRef chkHideCOAAmt As CheckBox, ByRef chkHideVar As CheckBox, ByRef chkHideNetVar As CheckBox, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
         Dim dsCompare_Batch As DataSet
         Dim dtCompare_Batch As DataTable
         Dim paramGroupCode As Data.SqlClient.SqlParameter

@@ -43,7 +43,7 @@ Public Class clsRptDCFCatFormula
     ''' Fills the DCF type lookup from the system parameters of type 'DCFType', ordered by
     ''' ParameterID, with Description as the displayed value.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboType As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboType As DrateTix.FMerge_LookUp) As Boolean
         Try
             With cboType
                 .ConnectionString = clsConnection.strConnection
@@ -85,7 +85,7 @@ Public Class clsRptDCFCatFormula
     ''' error at a time. The order is period, then group or entity, then type, then the specific
     ''' code, then the group's categories. The result is True only when every check passes.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
                                 ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                 ByRef cboType As DrateTix.FMerge_LookUp, ByRef chkShowAll As System.Windows.Forms.CheckBox, _
                                 ByRef cboDCFTranxCat As DrateTix.FMerge_LookUp) As Boolean

@@ -40,7 +40,7 @@ Public Class clsRptDCFErrorTrack
     ''' Checks the period, then group or entity, then the group's categories, stopping at the first
     ''' failure. The result is True only when all three pass.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
                                 ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
 
         Dim ds As System.Data.DataSet

@@ -82,7 +82,7 @@ Public Class clsRptEditCOAMappingBatch
     ''' The period label shows the transaction year type. The period lookup is filled with no
     ''' filter.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
         Try
             pgTransactionYearType = clsData.TransactionYearType
 
@@ -240,7 +240,7 @@ Public Class clsRptEditCOAMappingBatch
     ''' Checks run in a fixed order and stop at the first failure. Only one error icon is shown at a
     ''' time: period, then folder text, then folder existence, then selection.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As FMerge_DataGridViewEntry, _
                                 ByRef cboPeriod As FMerge_LookUp, ByRef txtLocation As FMerge_TextBox) As Boolean
         Dim i, j As Integer
         Dim blnRecordSelect As Boolean

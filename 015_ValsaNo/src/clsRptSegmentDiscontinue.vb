@@ -156,7 +156,7 @@ Public Class clsRptSegmentDiscontinue
     ''' Checks run in the order from period, to period, entity, level. Each check stops at the first
     ''' blank picker, so only one error marker shows at a time.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
                                                     ByRef cboToPeriod As DrateTix.FMerge_LookUp, _
                                                     ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                                     ByRef cboLevel As DrateTix.FMerge_LookUp) As Boolean

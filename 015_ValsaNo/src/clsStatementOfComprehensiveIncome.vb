@@ -28,7 +28,7 @@ Public Class clsStatementOfComprehensiveIncome
     ''' Sets up the group, entity, period and level lookups. The result is set to True before any
     ''' work and is never reset. A failure is seen only through gf_ErrorHandler.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEnntity As DrateTix.FMerge_LookUp, ByRef chkJournal As System.Windows.Forms.CheckBox, ByRef chkShowDetail As System.Windows.Forms.CheckBox, ByRef cboLevel As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As System.Windows.Forms.Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEnntity As DrateTix.FMerge_LookUp, ByRef chkJournal As System.Windows.Forms.CheckBox, ByRef chkShowDetail As System.Windows.Forms.CheckBox, ByRef cboLevel As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As System.Windows.Forms.Label) As Boolean
         Try
             gf_IntializeForm = True
             ' Must be set before lblFromPeriod is filled below.
@@ -80,7 +80,7 @@ Public Class clsStatementOfComprehensiveIncome
     ''' Stops at the first failing check, so at most one error shows at a time. Any exception
     ''' returns False.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboLevel As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboLevel As DrateTix.FMerge_LookUp) As Boolean
         Try
             ErrorProvider.Clear()
             gf_Validate = True

@@ -269,7 +269,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
         End Try
     End Function
 
-    Public Function gf_SaveRecord(ByRef dtblAdvIntercoImportMain As DataTable, _
+    Public Overloads Function gf_SaveRecord(ByRef dtblAdvIntercoImportMain As DataTable, _
                                   ByRef dtblAdvIntercoImportSeliing As DataTable, _
                                   ByRef dtblAdvIntercoImportPurchase As DataTable, _
                                   ByRef dtblAdvIntercoImportUnrealProf As DataTable, _
@@ -320,7 +320,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
     ''' transaction. An empty sFinCode means insert; any other value updates that record. The return
     ''' value is set True only on commit, so every early Exit Function returns False.
     ''' </summary>
-    Private Function gf_SaveRecord(ByRef sFinCode As String, _
+    Private Overloads Function gf_SaveRecord(ByRef sFinCode As String, _
                                    ByRef sEntityCode As String, _
                                    ByRef sEntity As String, _
                                    ByRef sIsReference As String, _

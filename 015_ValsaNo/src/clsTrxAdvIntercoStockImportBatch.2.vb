@@ -3,7 +3,7 @@ Imports FMergeBusiness
 Partial Public Class clsTrxAdvIntercoStockImportBatch
     Inherits clsData
 
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef strBatchName As String, ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef sFormName As String, ByRef blnIsSubGroup As Boolean, ByRef cboExportOption As DrateTix.FMerge_LookUp, ByRef cboImportOption As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef strBatchName As String, ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef sFormName As String, ByRef blnIsSubGroup As Boolean, ByRef cboExportOption As DrateTix.FMerge_LookUp, ByRef cboImportOption As DrateTix.FMerge_LookUp) As Boolean
 
         Try
             Dim sSql As String = ""
@@ -178,7 +178,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
         End Try
     End Function
 
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef chkAll As CheckBox, ByRef sFormName As String, ByRef blnIsSubGroup As Boolean, ByRef cboExportOption As DrateTix.FMerge_LookUp, ByRef cboImportOption As DrateTix.FMerge_LookUp, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef chkAll As CheckBox, ByRef sFormName As String, ByRef blnIsSubGroup As Boolean, ByRef cboExportOption As DrateTix.FMerge_LookUp, ByRef cboImportOption As DrateTix.FMerge_LookUp, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
 
         Try
             Dim dsBatch As DataSet

@@ -59,7 +59,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch : Inherits clsData
     ''' The export option list depends on blnSubGroup, while the import list always uses
     ''' AdvInterInvInvTranOption. Either combo may be Nothing and is then left alone.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As Label, ByRef blnSubGroup As Boolean, ByRef cboExportOption As FMerge_LookUp, ByRef cboImportOption As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As Label, ByRef blnSubGroup As Boolean, ByRef cboExportOption As FMerge_LookUp, ByRef cboImportOption As FMerge_LookUp) As Boolean
         Try
             pgTransactionYearType = TransactionYearType
             ' The period label shows the year type rather than a fixed caption.
@@ -96,7 +96,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch : Inherits clsData
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboBatch As FMerge_LookUp, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboBatch As FMerge_LookUp, ByRef sFormName As String) As Boolean
         Try
             With cboBatch
                 .ConnectionString = clsConnection.strConnection
@@ -205,7 +205,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch : Inherits clsData
     ''' ErrorProvider and returns False. sType is "Save", "Import" or "Process" and defaults to
     ''' "Save".
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef blnIsSubGroup As Boolean, ByRef rbtnImport As RadioButton, ByRef cboExportOption As FMerge_LookUp, ByRef cboImportOption As FMerge_LookUp, ByRef txtLocation As FMerge_TextBox, Optional ByVal sType As String = "Save") As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef blnIsSubGroup As Boolean, ByRef rbtnImport As RadioButton, ByRef cboExportOption As FMerge_LookUp, ByRef cboImportOption As FMerge_LookUp, ByRef txtLocation As FMerge_TextBox, Optional ByVal sType As String = "Save") As Boolean
         Dim intSelected As Integer
         Dim blnOpeningYear As Boolean
         Dim intRow As Integer
@@ -341,7 +341,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch : Inherits clsData
     ''' error on that cell. Ticked rows before it get their error text cleared, and rows after it
     ''' keep whatever error text they had.
     ''' </summary>
-    Private Function gf_Validate(ByRef dgvDetail As FMerge_DataGridViewEntry) As Boolean
+    Private Overloads Function gf_Validate(ByRef dgvDetail As FMerge_DataGridViewEntry) As Boolean
         Dim intRow As Integer
 
         Try

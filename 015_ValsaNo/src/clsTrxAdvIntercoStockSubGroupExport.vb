@@ -59,7 +59,7 @@ Public Class clsTrxAdvIntercoStockSubGroupExport
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboExclusion As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboExclusion As FMerge_LookUp) As Boolean
         Try
 
             With cboExclusion
@@ -75,7 +75,7 @@ Public Class clsTrxAdvIntercoStockSubGroupExport
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As FMerge_LookUp, _
                                 ByRef txtDefaultLoc As FMerge_TextBox, ByRef chkDefaultName As System.Windows.Forms.CheckBox, ByRef txtFileName As FMerge_TextBox, _
                                 ByRef cboExclusion As FMerge_LookUp, ByRef cboExportOption As FMerge_LookUp) As Boolean
 

@@ -50,7 +50,7 @@ Public Class clsTrxBatchImportTBMultiPeriod
     Public Overrides Function gf_Validate() As Boolean
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
                 ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label, _
                     ByRef cboToPeriod As DrateTix.FMerge_LookUp, ByRef lblToPeriod As Label, _
                     ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, _
@@ -575,7 +575,7 @@ Public Class clsTrxBatchImportTBMultiPeriod
     ''' failure shows a message box and stops. Then the entity, location and period range are
     ''' checked through ErrorProvider.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                 ByRef cboEntity As DrateTix.FMerge_LookUp, _
                 ByRef txtLocation As DrateTix.FMerge_TextBox, _
                 ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
@@ -686,7 +686,7 @@ Public Class clsTrxBatchImportTBMultiPeriod
     ''' Pre-checks one grid row. A hidden row clears only blnContinue and returns False. Every other
     ''' failure clears both blnContinue and blnMainContinue and leaves the reason in Status.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                 ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                 ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                 ByRef cboPeriod As DrateTix.FMerge_LookUp, _
@@ -763,7 +763,7 @@ Public Class clsTrxBatchImportTBMultiPeriod
     ''' the balance and writes an audit record. Each checked failure rolls back and writes the
     ''' reason to the row's Status cell.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                      ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                      ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                      ByRef intRow As Integer, _

@@ -64,7 +64,7 @@ Public Class clsTrxCFSubGroupAcqDispExport
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                     ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                     ByRef lblPeriod As Label) As Boolean
         Try
@@ -93,7 +93,7 @@ Public Class clsTrxCFSubGroupAcqDispExport
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                 ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, _
                                 ByRef chkDefaultName As CheckBox, _

@@ -92,7 +92,7 @@ Public Class clsTrxCashFlowSubGroupForexExport
     ''' <summary>
     ''' Function that used for intialize the form and retrieve the lookup looping and default value Setting
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp,
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp,
                                      ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
         Try
             ' Kept in a public field and shown on lblPeriod.
@@ -120,7 +120,7 @@ Public Class clsTrxCashFlowSubGroupForexExport
     ''' <summary>
     ''' Function that used for validate the form before start save function or process the excel import
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As FMerge_LookUp,
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboPeriod As FMerge_LookUp,
                                 ByRef txtDefaultLoc As FMerge_TextBox, ByRef cboGroup As FMerge_LookUp,
                                 ByRef chkDefaultName As CheckBox, ByRef txtFileName As FMerge_TextBox) As Boolean
         Try

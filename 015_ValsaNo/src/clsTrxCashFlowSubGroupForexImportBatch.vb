@@ -65,7 +65,7 @@ Public Class clsTrxCashFlowSubGroupForexImportBatch
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                      ByRef lblPeriod As System.Windows.Forms.Label) As Boolean
         Try
             ' The label shows whether transactions follow the financial year or the calendar year,
@@ -78,7 +78,7 @@ Public Class clsTrxCashFlowSubGroupForexImportBatch
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboBatch As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboBatch As DrateTix.FMerge_LookUp) As Boolean
         Try
             ' retrieve batch cash flow subgroup transaction
             With cboBatch
@@ -170,7 +170,7 @@ Public Class clsTrxCashFlowSubGroupForexImportBatch
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                 ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                 ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                 ByRef cboPeriod As DrateTix.FMerge_LookUp, _
@@ -293,7 +293,7 @@ Public Class clsTrxCashFlowSubGroupForexImportBatch
         End Try
     End Function
 
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                   ByRef strBatchName As String, _
                                   ByRef txtLocation As DrateTix.FMerge_TextBox, _
                                   ByRef sFormName As String) As Boolean
@@ -467,7 +467,7 @@ Public Class clsTrxCashFlowSubGroupForexImportBatch
         End Try
     End Function
 
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                          ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                          ByRef txtLocation As DrateTix.FMerge_TextBox, _
                                          ByRef chkAll As CheckBox, _
@@ -2271,7 +2271,7 @@ UserExit:
         End Try
     End Function
 
-    Private Function gf_SaveRecord(ByRef dtblCashFlowSubGroupForexMain As DataTable, _
+    Private Overloads Function gf_SaveRecord(ByRef dtblCashFlowSubGroupForexMain As DataTable, _
                                    ByRef dtblCashFlowSubgroupForexDetail As DataTable, _
                                    ByRef dtblCashFlowSubGroupMIAcqDispOther As DataTable, _
                                    ByRef dtblCashFlowSubGroupMIAcqDispEX As DataTable, _
@@ -2310,7 +2310,7 @@ UserExit:
         End Try
     End Function
 
-    Private Function gf_SaveRecord(ByRef sFinCode As String, _
+    Private Overloads Function gf_SaveRecord(ByRef sFinCode As String, _
                                    ByRef sEntityCode As String, _
                                    ByRef sEntity As String, _
                                    ByRef cboPeriod As DrateTix.FMerge_LookUp, _

@@ -67,7 +67,7 @@ Public Class clsTrxCompareCOABatch
     ''' <summary>
     ''' Both lookups list only the current group's versions and batches.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboVersion As DrateTix.FMerge_LookUp, ByRef cboBatch As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboVersion As DrateTix.FMerge_LookUp, ByRef cboBatch As DrateTix.FMerge_LookUp) As Boolean
         Try
 
             With cboVersion
@@ -95,7 +95,7 @@ Public Class clsTrxCompareCOABatch
     ''' when sType is "Save". Any other sType skips it. At least one row must be ticked. The
     ''' file-name check runs only for "Process" with import selected.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef rbtnImport As RadioButton, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef rbtnImport As RadioButton, _
         ByRef cboVersion As DrateTix.FMerge_LookUp, ByRef txtLocation As DrateTix.FMerge_TextBox, Optional ByVal sType As String = "Save") As Boolean
         Dim iCount As Integer
 
@@ -171,7 +171,7 @@ Public Class clsTrxCompareCOABatch
     ''' Every ticked row before the first missing name has its error cleared. Rows after it keep
     ''' their previous ErrorText.
     ''' </summary>
-    Private Function gf_Validate(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Private Overloads Function gf_Validate(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry) As Boolean
 
         Try
             gf_Validate = True
@@ -205,7 +205,7 @@ Public Class clsTrxCompareCOABatch
     ''' deleted, then the main row and one detail row per ticked grid row are inserted. If no row is
     ''' ticked, the delete is still committed and the batch is simply removed.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
       ByRef strBatchName As String, ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef sFormName As String, ByRef cboVersion As DrateTix.FMerge_LookUp) As Boolean
 
         Dim iCount As Integer
@@ -345,7 +345,7 @@ Public Class clsTrxCompareCOABatch
     ''' fills its file name, unticks the others and hides them. bBatchValidate comes back True only
     ''' when the batch has rows.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
        ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef chkAll As CheckBox, _
        ByRef sFormName As String, ByRef cboVersion As DrateTix.FMerge_LookUp, _
        Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean

@@ -41,7 +41,7 @@ Public Class clsTrxCompareDeleteBatch
 
 #Region "INITIALIZE COMBOBOX PROCEDURE"
 
-    Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, _
+    Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, _
                               ByRef cboVersion As DrateTix.FMerge_LookUp) As Boolean
         Try
 
@@ -88,7 +88,7 @@ Public Class clsTrxCompareDeleteBatch
 
     End Function
 
-    Function gf_IntializeForm(ByRef lblPeriod As Windows.Forms.Label, _
+    Overloads Function gf_IntializeForm(ByRef lblPeriod As Windows.Forms.Label, _
                               ByRef cboYear As DrateTix.FMerge_LookUp) As Boolean
 
         Try
@@ -796,7 +796,7 @@ Public Class clsTrxCompareDeleteBatch
     ''' This returns True only when the grid has rows and at least one Select cell is ticked. Any
     ''' exception is reported through gf_ErrorHandler and the result is False.
     ''' </summary>
-    Function gf_Validate(ByRef ErrorProvider As Windows.Forms.ErrorProvider, _
+    Overloads Function gf_Validate(ByRef ErrorProvider As Windows.Forms.ErrorProvider, _
                          ByRef chkShowAll As Windows.Forms.CheckBox, _
                          ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
 

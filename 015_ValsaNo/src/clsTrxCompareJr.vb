@@ -47,7 +47,7 @@ Public Class clsTrxCompareJr
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgvJournalEntry As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvJournalEntry As DrateTix.FMerge_DataGridViewEntry) As Boolean
 
         Try
 
@@ -122,7 +122,7 @@ Public Class clsTrxCompareJr
 
     End Function
 
-    Public Function gf_RetrieveRecord(ByRef iLevel As Integer, ByRef sFinCode As String, _
+    Public Overloads Function gf_RetrieveRecord(ByRef iLevel As Integer, ByRef sFinCode As String, _
             ByRef dtblJr As DataTable, ByRef dgvJournalEntry As DrateTix.FMerge_DataGridViewEntry) As Boolean
 
         Dim strFilter As String
@@ -382,7 +382,7 @@ Public Class clsTrxCompareJr
 
     End Sub
 
-    Public Function gf_Validate(ByRef dgvJournalEntry As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_Validate(ByRef dgvJournalEntry As DrateTix.FMerge_DataGridViewEntry, _
                 ByRef ErrorProvider As ErrorProvider) As Boolean
 
         Dim intRow As Integer
@@ -464,7 +464,7 @@ Public Class clsTrxCompareJr
 
     End Function
 
-    Public Function gf_SaveRecord(ByRef iLevel As Integer, ByRef sFinCode As String, _
+    Public Overloads Function gf_SaveRecord(ByRef iLevel As Integer, ByRef sFinCode As String, _
             ByRef dtblJr As DataTable, ByRef dgvJournalEntry As DrateTix.FMerge_DataGridViewEntry) As Boolean
 
         Dim intRow As Integer

@@ -177,7 +177,7 @@ Partial Public Class clsTrxCompareTool
     ''' entity, version and period is removed, then the detail rows; no transaction is used and the
     ''' main row is kept. An empty sFinCode returns False with nothing deleted.
     ''' </summary>
-    Public Function gf_DeleteRecord(ByRef sFinCode As String, ByRef cboEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboVersion As FMerge_LookUp, ByRef bAll As Boolean, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, ByRef cboEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboVersion As FMerge_LookUp, ByRef bAll As Boolean, ByRef sFormName As String) As Boolean
         Dim spar_FinCode As SqlParameter
         Dim sStoredProcedureName As String
         Dim sEntity As String
@@ -257,7 +257,7 @@ Partial Public Class clsTrxCompareTool
     ''' Stops at the first batch delete that fails, and deletes already done are not undone here.
     ''' The COA batch call takes no period code.
     ''' </summary>
-    Private Function gf_DeleteRecord(ByRef cboEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboVersion As FMerge_LookUp) As Boolean
+    Private Overloads Function gf_DeleteRecord(ByRef cboEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboVersion As FMerge_LookUp) As Boolean
         Dim sFin_Entity_Main_Code As String
         Dim sFin_CompareVer_Code As String
         Dim sFin_Period_Code As String
@@ -294,7 +294,7 @@ Partial Public Class clsTrxCompareTool
     ''' and combos. Returns True even when either query finds no row, and the controls then keep
     ''' what gf_IntializeForm or the previous record left.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef cboEntity As FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboPeriod As FMerge_LookUp, ByRef cboVersion As FMerge_LookUp, ByRef cboMappingSort As FMerge_LookUp, ByRef cboFilterLevel4 As FMerge_LookUp, ByRef cboRedunLevel4 As FMerge_LookUp, ByRef cboMainCat As FMerge_LookUp, ByRef txtCode As FMerge_TextBox, ByRef txtDescription As FMerge_TextBox, ByRef chkMapHideMap As CheckBox, ByRef chkL2VarZero As CheckBox, ByRef chkL2NetVar As CheckBox, ByRef chkL2ExpectedValue As CheckBox, ByRef chkL3VarZero As CheckBox, ByRef chkL3NetVar As CheckBox, ByRef chkL3ExpectedValue As CheckBox, ByRef chkL4VarZero As CheckBox, ByRef chkL4NetVar As CheckBox, ByRef chkL4ExpectedValue As CheckBox, ByRef cboSubCat As FMerge_LookUp, ByRef chkUnMap As CheckBox, ByRef chkMapL4 As CheckBox, ByRef chkMapWithError As CheckBox, ByRef chkMapWithoutError As CheckBox, ByRef chkL2Amt As CheckBox, ByRef chkL3Amt As CheckBox, ByRef chkL4Amt As CheckBox, ByRef chkMainCatFilter As CheckBox, ByRef chkSubCatFilter As CheckBox, ByRef chkL2HideTB As CheckBox, ByRef chkL3HideTB As CheckBox, ByRef chkL4HideTB As CheckBox) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef cboEntity As FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboPeriod As FMerge_LookUp, ByRef cboVersion As FMerge_LookUp, ByRef cboMappingSort As FMerge_LookUp, ByRef cboFilterLevel4 As FMerge_LookUp, ByRef cboRedunLevel4 As FMerge_LookUp, ByRef cboMainCat As FMerge_LookUp, ByRef txtCode As FMerge_TextBox, ByRef txtDescription As FMerge_TextBox, ByRef chkMapHideMap As CheckBox, ByRef chkL2VarZero As CheckBox, ByRef chkL2NetVar As CheckBox, ByRef chkL2ExpectedValue As CheckBox, ByRef chkL3VarZero As CheckBox, ByRef chkL3NetVar As CheckBox, ByRef chkL3ExpectedValue As CheckBox, ByRef chkL4VarZero As CheckBox, ByRef chkL4NetVar As CheckBox, ByRef chkL4ExpectedValue As CheckBox, ByRef cboSubCat As FMerge_LookUp, ByRef chkUnMap As CheckBox, ByRef chkMapL4 As CheckBox, ByRef chkMapWithError As CheckBox, ByRef chkMapWithoutError As CheckBox, ByRef chkL2Amt As CheckBox, ByRef chkL3Amt As CheckBox, ByRef chkL4Amt As CheckBox, ByRef chkMainCatFilter As CheckBox, ByRef chkSubCatFilter As CheckBox, ByRef chkL2HideTB As CheckBox, ByRef chkL3HideTB As CheckBox, ByRef chkL4HideTB As CheckBox) As Boolean
         Dim dsMain As DataSet
         Dim dtCommand As DataTable
         Dim drCommand As DataRow

@@ -35,7 +35,7 @@ Partial Public Class clsTrxCompareTool : Inherits clsData
     ''' <summary>
     ''' Errors go to the shared handler and are not rethrown to the caller.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, _
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, _
                                      ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef lblPeriod As System.Windows.Forms.Label, _
                                      ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboVersion As DrateTix.FMerge_LookUp, _
                                      ByRef cboMappingSort As DrateTix.FMerge_LookUp, ByRef cboFilterLevel4 As DrateTix.FMerge_LookUp, _
@@ -91,7 +91,7 @@ Partial Public Class clsTrxCompareTool : Inherits clsData
         End Try
     End Function
 
-    Private Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef lblPeriod As System.Windows.Forms.Label, _
+    Private Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef lblPeriod As System.Windows.Forms.Label, _
                                       ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboVersion As DrateTix.FMerge_LookUp, _
                                       ByRef cboMappingSort As DrateTix.FMerge_LookUp, ByRef cboFilterLevel4 As DrateTix.FMerge_LookUp, _
                                        ByRef cboRedunLevel4 As DrateTix.FMerge_LookUp, ByRef cboMainCat As DrateTix.FMerge_LookUp) As Boolean

@@ -3,6 +3,21 @@ Imports FMergeBusiness
 Partial Public Class clsTrxDataExtractExportConsol
     Inherits clsData
 
+    Public Overrides Function gf_DeleteRecord() As Boolean
+    End Function
+
+    Public Overrides Function gf_IntializeForm() As Boolean
+    End Function
+
+    Public Overrides Function gf_RetrieveRecord() As DataSet
+    End Function
+
+    Public Overrides Function gf_SaveRecord() As Boolean
+    End Function
+
+    Public Overrides Function gf_Validate() As Boolean
+    End Function
+
 
     ''' <summary>
     ''' Get Previous Year Maximum Period from M_FiscalPeriodGroupId

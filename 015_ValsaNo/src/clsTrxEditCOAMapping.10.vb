@@ -165,7 +165,7 @@ Partial Public Class clsTrxEditCOAMapping
     ''' detail rows go and no transaction is begun or ended here. An empty sFinCode exits at once
     ''' and returns False.
     ''' </summary>
-    Public Function gf_DeleteRecord(ByRef sFinCode As String, ByRef bAll As Boolean, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, ByRef bAll As Boolean, ByRef sFormName As String) As Boolean
         Dim pParamFinCode As SqlClient.SqlParameter
         Dim sCode As String = ""
         Dim sAuditTrailEntityCode As String = ""
@@ -240,7 +240,7 @@ Partial Public Class clsTrxEditCOAMapping
     ''' period reads. The Extra record sets the sort lookup and the hide checkboxes, which the grid
     ''' loaders below read. Any failure is reported through gf_ErrorHandler and returns False.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDescription As DrateTix.FMerge_TextBox, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef txtCode As DrateTix.FMerge_TextBox, ByRef txtDescription As DrateTix.FMerge_TextBox, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, _
                     ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef txtEffectiveYear As DrateTix.FMerge_TextBox, ByRef cboEffectivePeriod As DrateTix.FMerge_LookUp, ByRef lblEffectivePeriod As Label, ByRef cboTBType As DrateTix.FMerge_LookUp, _
                     ByRef cboMappingSort As DrateTix.FMerge_LookUp, ByRef chkMapHideMap As CheckBox, ByRef chkL2NetVar As CheckBox, ByRef chkL2VarZero As CheckBox, ByRef chkL3NetVar As CheckBox, ByRef chkL3VarZero As CheckBox, ByRef chkL4NetVar As CheckBox, ByRef chkL4VarZero As CheckBox, ByRef chkL2HideTB As CheckBox, ByRef chkL3HideTB As CheckBox, ByRef chkL4HideTB As CheckBox, _
                     ByRef dgvTB As DrateTix.FMerge_DataGridViewEntry, ByRef dgvMapping As DrateTix.FMerge_DataGridViewEntry, ByRef dgvLevel2 As DrateTix.FMerge_DataGridViewEntry, ByRef dgvLevel3 As DrateTix.FMerge_DataGridViewEntry, ByRef dgvLevel4 As DrateTix.FMerge_DataGridViewEntry, _

@@ -151,7 +151,7 @@ Partial Public Class clsTrxEditCOAMapping
         End Try
     End Sub
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
 
         Try
             ErrorProvider.Clear()
@@ -204,7 +204,7 @@ Partial Public Class clsTrxEditCOAMapping
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef sFinCode As String, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef sFinCode As String, _
                                 ByRef txtCode As DrateTix.FMerge_TextBox, _
                                 ByRef txtDescription As DrateTix.FMerge_TextBox, _
                                 ByRef cboEntity As DrateTix.FMerge_LookUp, _
@@ -309,7 +309,7 @@ Partial Public Class clsTrxEditCOAMapping
         End Try
     End Function
 
-    Private Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef iType As Integer, ByRef txtValidatedObj As DrateTix.FMerge_TextBox, _
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef iType As Integer, ByRef txtValidatedObj As DrateTix.FMerge_TextBox, _
                                  ByRef sFinCode As String) As Boolean
         Dim dsValidate As DataSet
         Dim sSQLCmd, sObjLbl, sValidate As String
@@ -360,7 +360,7 @@ Partial Public Class clsTrxEditCOAMapping
         End Try
     End Function
 
-    Private Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, _
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                  ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sFinCode As String) As Boolean
         Dim dsValidate As DataSet
         Dim sSQLCmd As String

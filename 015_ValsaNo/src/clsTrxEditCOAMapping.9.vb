@@ -14,7 +14,7 @@ Partial Public Class clsTrxEditCOAMapping
     ''' record; otherwise the existing one is updated. Returns True only after the commit; every
     ''' failure path rolls back first.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef sFinCode As String, ByRef txtCode As DrateTix.FMerge_TextBox, _
+    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef txtCode As DrateTix.FMerge_TextBox, _
                                   ByRef txtDescription As DrateTix.FMerge_TextBox, _
                                   ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                   ByRef cboPeriod As DrateTix.FMerge_LookUp, _

@@ -33,7 +33,7 @@ Partial Public Class clsTrxEditCOAMapping
     ''' <summary>
     ''' Fills the summary grid for the current group and year, then sets up the lookup lists.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridView_Ext, _
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridView_Ext, _
                                       ByRef cboEntity As FMerge_LookUp, _
                                       ByRef lblPeriod As Label, _
                                       ByRef cboPeriod As FMerge_LookUp, _
@@ -90,7 +90,7 @@ Partial Public Class clsTrxEditCOAMapping
         End Try
     End Function
 
-    Private Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, _
+    Private Overloads Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, _
                                       ByRef lblPeriod As Label, _
                                       ByRef cboPeriod As FMerge_LookUp, _
                                       ByRef cboMappingSort As FMerge_LookUp, _

@@ -47,7 +47,7 @@ Public Class clsTrxHistoricalValueBatch
     ''' Builds the grid and period lookup first, then the batch-name and entity lookups, all limited
     ''' to the current group.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry _
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry _
                                     , ByRef cboPeriod As FMerge_LookUp _
                                     , ByRef lblPeriod As Label _
                                     , ByRef cboBatch As FMerge_LookUp _
@@ -90,7 +90,7 @@ Public Class clsTrxHistoricalValueBatch
     ''' record and at least one historical-value setup. The batch columns are then added after the
     ''' eight query columns.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry _
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry _
                                     , ByRef cboPeriod As FMerge_LookUp _
                                     , ByRef lblPeriod As Label) As Boolean
 
@@ -274,7 +274,7 @@ Public Class clsTrxHistoricalValueBatch
     ''' Full check before saving or processing. sType "Save" adds the batch-name checks. The
     ''' aggregate code is required in both cases, and the year lock is checked last.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider _
                                 , ByRef dgvDetails As FMerge_DataGridViewEntry _
                                 , ByRef cboBatch As FMerge_LookUp _
                                 , ByRef cboPeriod As FMerge_LookUp _
@@ -324,7 +324,7 @@ Public Class clsTrxHistoricalValueBatch
     ''' and every selected row without All has a grouping plan. Status and Progress are cleared on
     ''' all rows first, so earlier results disappear even when validation then fails.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider _
                                 , ByRef dgvDetails As FMerge_DataGridViewEntry _
                                 , ByRef cboPeriod As FMerge_LookUp) As Boolean
 
@@ -501,7 +501,7 @@ Public Class clsTrxHistoricalValueBatch
     ''' batch exists and leaves the grid alone. When the batch has no rows, the grid is left
     ''' unchanged.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry _
                                         , ByRef cboBatch As FMerge_LookUp _
                                         , ByRef chkAll As CheckBox _
                                         , ByRef txtAggregateCode As FMerge_TextBox _

@@ -31,7 +31,7 @@ Public Class clsTrxInterCoDivBatch
     Overrides Function gf_Validate() As Boolean
     End Function
 
-    Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboFilterGroup As DrateTix.FMerge_LookUp) As Boolean
+    Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboFilterGroup As DrateTix.FMerge_LookUp) As Boolean
         Dim oException As Exception
 
         Try
@@ -54,7 +54,7 @@ Public Class clsTrxInterCoDivBatch
     ''' Lists dividend records for the current group and fiscal year, narrowed by the year type.
     ''' Rebuilds the grid from scratch on every call.
     ''' </summary>
-    Function gf_IntializeForm(ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
+    Overloads Function gf_IntializeForm(ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
         Dim dsResult As DataSet
         Dim strYear As String
         Dim strSQL As String
@@ -166,7 +166,7 @@ Public Class clsTrxInterCoDivBatch
         End Try
     End Function
 
-    Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, _
+    Overloads Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, _
                      ByRef cboAgrEntity As DrateTix.FMerge_LookUp) As Boolean
         Dim oException As Exception
 
@@ -276,7 +276,7 @@ Public Class clsTrxInterCoDivBatch
     ''' Checks, in order, the period, at least one selected row, and the year lock. Stops at the
     ''' first failure with the error on the offending control.
     ''' </summary>
-    Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
+    Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
                             ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
         Dim liCounter As Integer
         Dim oException As Exception

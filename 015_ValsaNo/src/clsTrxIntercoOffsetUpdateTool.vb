@@ -134,7 +134,7 @@ Public Class clsTrxIntercoOffsetUpdateTool
     ''' A period is required first. Then at least one row must be ticked. The year-lock check runs
     ''' only when both pass.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
         Try
             Dim intRowCount As Integer
             gf_Validate = True

@@ -57,7 +57,7 @@ Public Class clsTrxInvTELNODORBatch
     'Comment:   Populate the GridView from the M_InvTELNODORSetup_Main table
     '************************************************************************
 #End Region
-    Public Function gf_IntializeForm(ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sFormName As String) As Boolean
         Try
 
             Dim dsDetails As DataSet
@@ -188,7 +188,7 @@ Public Class clsTrxInvTELNODORBatch
     'Comment:   Set up the batch, period and account lookups
     '************************************************************************
 #End Region
-    Public Function gf_IntializeForm(ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                      ByRef lblPeriod As Label, ByRef cboMIBS As DrateTix.FMerge_LookUp, _
                                      ByRef cboMIPL As DrateTix.FMerge_LookUp, _
                                      ByRef sFormName As String) As Boolean
@@ -313,7 +313,7 @@ Public Class clsTrxInvTELNODORBatch
     'Comment:   Retrieve the saved batch & populate the GridView
     '************************************************************************
 #End Region
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                       ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                       ByRef chkAll As CheckBox, _
                                       ByRef txtDefaultAggregate As DrateTix.FMerge_TextBox, _
@@ -872,7 +872,7 @@ Public Class clsTrxInvTELNODORBatch
     ''' Stores one NCI percentage for a set-up and period. The code arrives as text and is sent as
     ''' an integer, so a non-numeric code makes the call fail, which is reported only as False.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef sFin_InvTELNODORSetupCode As String, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef numNCIPercenatage As Double) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef sFin_InvTELNODORSetupCode As String, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef numNCIPercenatage As Double) As Boolean
         Try
             gf_SaveRecord = True
             Dim Param1 As SqlParameter

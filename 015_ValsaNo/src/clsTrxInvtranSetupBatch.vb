@@ -41,7 +41,7 @@ Public Class clsTrxInvtranSetupBatch
     ''' Builds the selection grid for one form. "Trx_InvtranSetup_Batch" lists setups with
     ''' IsAssociate = 0; every other form name lists IsAssociate = 1.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry,
+    Public Overloads Function gf_IntializeForm(ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry,
                                      ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sFormName As String) As Boolean
         Try
             Dim dstDetails As DataSet
@@ -142,7 +142,7 @@ Public Class clsTrxInvtranSetupBatch
     ''' <summary>
     ''' Sets up the batch, period and MI account lookups for a form. Errors are swallowed.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboBatch As DrateTix.FMerge_LookUp,
+    Public Overloads Function gf_IntializeForm(ByRef cboBatch As DrateTix.FMerge_LookUp,
                                      ByRef cboPeriod As DrateTix.FMerge_LookUp,
                                      ByRef lblPeriod As Label,
                                      ByRef cboMIBS As DrateTix.FMerge_LookUp,
@@ -205,7 +205,7 @@ Public Class clsTrxInvtranSetupBatch
     ''' <summary>
     ''' Sets up the filter lookups: a group list, a second group list, and entities.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp,
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp,
                                      ByRef cboEntity As DrateTix.FMerge_LookUp,
                                      ByRef cboAgrGroup As DrateTix.FMerge_LookUp) As Boolean
 
@@ -396,7 +396,7 @@ Public Class clsTrxInvtranSetupBatch
     ''' Generate: the Aggregate Code 2 conflict check. Finally, for everything except Save: the year
     ''' lock.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry,
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry,
                                 ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sType As String,
                                 ByRef txtDefaultAggregate As DrateTix.FMerge_TextBox,
                                  ByRef txtDefaultRemark As DrateTix.FMerge_TextBox,
@@ -538,7 +538,7 @@ Public Class clsTrxInvtranSetupBatch
     ''' Status, Progress and status colour are reset on every row before any check. A failed
     ''' validation therefore still clears the results of the previous run.
     ''' </summary>
-    Private Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider,
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider,
                                  ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry,
                                 ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sType As String) As Boolean
         Try
@@ -834,7 +834,7 @@ Public Class clsTrxInvtranSetupBatch
     ''' only reports whether the batch exists and leaves the controls and grid untouched. Exceptions
     ''' are swallowed.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry,
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry,
                                       ByRef cboBatch As DrateTix.FMerge_LookUp,
                                       ByRef chkAll As CheckBox,
                                       ByRef txtDefaultAggregate As DrateTix.FMerge_TextBox,
@@ -1407,7 +1407,7 @@ Public Class clsTrxInvtranSetupBatch
     ''' Stores the NCI percentage of one setup for the chosen period. A failure returns False and
     ''' shows no message.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef sFinInvTranSetupCode As String, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef numNCIPercenatage As Double) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef sFinInvTranSetupCode As String, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef numNCIPercenatage As Double) As Boolean
         Try
             gf_SaveRecord = True
             Dim strSPName As String = "Finproc_Trx_InvTran_Monthly_NCIInsert"

@@ -26,7 +26,7 @@ Public Class clsTrxMBRSModifyXBRLtool
     Public Overrides Function gf_Validate() As Boolean
 
     End Function
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                    ByRef txtDefaultLoc As DrateTix.FMerge_TextBox) As Boolean
         Try
 

@@ -9,7 +9,7 @@ Partial Public Class clsTrxSOCIEEntry
     ''' Rebuilds all five grids from scratch: rows are cleared, then columns, then the columns are
     ''' inserted at fixed positions.
     ''' </summary>
-    Function gf_IntializeForm(ByRef dgvOCITranx As DrateTix.FMerge_DataGridViewEntry, ByRef dgvSOCIETranx As DrateTix.FMerge_DataGridViewEntry, ByRef dgvPYAdj As DrateTix.FMerge_DataGridViewEntry, ByRef dgvTransferTop As DrateTix.FMerge_DataGridViewEntry, ByRef dgvTransferBottom As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Overloads Function gf_IntializeForm(ByRef dgvOCITranx As DrateTix.FMerge_DataGridViewEntry, ByRef dgvSOCIETranx As DrateTix.FMerge_DataGridViewEntry, ByRef dgvPYAdj As DrateTix.FMerge_DataGridViewEntry, ByRef dgvTransferTop As DrateTix.FMerge_DataGridViewEntry, ByRef dgvTransferBottom As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
 
             Dim UpdateButtonColumn As New DataGridViewButtonColumn()

@@ -11,7 +11,7 @@ Partial Public Class clsTrxSOCIEEntry
     ''' lock of the period already saved on the record. When a grid fails, its tab is selected so
     ''' the cell errors are visible.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                  ByRef cboPeriod As FMerge_LookUp, _
                                  ByRef cboGroup As FMerge_LookUp, _
                                  ByRef cboEntity As FMerge_LookUp, _
@@ -217,7 +217,7 @@ Partial Public Class clsTrxSOCIEEntry
     ''' <summary>
     ''' Do an inital validation before retrieving children class
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                  ByRef cboPeriod As FMerge_LookUp, _
                                  ByRef cboGroup As FMerge_LookUp, _
                                  ByRef cboEntity As FMerge_LookUp, _
@@ -261,7 +261,7 @@ Partial Public Class clsTrxSOCIEEntry
     ''' <summary>
     ''' Check against two identical records in the database
     ''' </summary>
-    Private Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                  ByRef cboPeriod As FMerge_LookUp, _
                                  ByRef cboGroup As FMerge_LookUp, _
                                  ByRef cboEntity As FMerge_LookUp, _

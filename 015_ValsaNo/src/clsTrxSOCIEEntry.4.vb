@@ -17,7 +17,7 @@ Partial Public Class clsTrxSOCIEEntry
     ''' Saves one SOCIE entry and all its tabs in a single transaction. Returns True only after the
     ''' commit.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef sFinCode As String, _
+    Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, _
                                   ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
                                  ByRef cboPeriod As FMerge_LookUp, _
                                 ByRef cboMainCat As FMerge_LookUp, ByRef cboSubCategory As FMerge_LookUp, _
@@ -461,7 +461,7 @@ Partial Public Class clsTrxSOCIEEntry
     ''' Fills the ByRef values from the stored record for the current GroupId. If no row matches,
     ''' they keep the values they held on entry.
     ''' </summary>
-    Private Function gf_RetrieveRecord(ByRef sFinCode As String, _
+    Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, _
                              ByRef sFinPeriodCode As String, ByRef sFiscalPeriod As String, _
                             ByRef sMainCategoryCode As String, ByRef sMainCategory As String, _
                             ByRef sSubCategoryCode As String, ByRef sSubCategory As String, _

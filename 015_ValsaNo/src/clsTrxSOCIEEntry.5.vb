@@ -18,7 +18,7 @@ Partial Public Class clsTrxSOCIEEntry
     ''' Deletes the details of sFinCode. With bAll, it also writes a Delete audit record and deletes
     ''' the main record, committing only if every step succeeds.
     ''' </summary>
-    Public Function gf_DeleteRecord(ByRef sFinCode As String, ByRef bAll As Boolean, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, ByRef bAll As Boolean, ByRef sFormName As String) As Boolean
         Dim SqlParam As SqlParameter
         Dim sProcName As String
         Dim sYear As String, sPeriod As String, sDate As String, sMonth As String, sRefNo As String, _

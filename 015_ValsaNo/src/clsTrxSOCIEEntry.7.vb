@@ -11,7 +11,7 @@ Partial Public Class clsTrxSOCIEEntry : Inherits clsData
     ''' lookups, prepares the grids, then fills the OCI, SOCIE transaction, prior-year adjustment
     ''' and top transfer grids in that order. It returns False after reporting an error.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sFinTemplateCode As String, ByRef cboGroup As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinTemplateCode As String, ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                       ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboMainCat As DrateTix.FMerge_LookUp, _
                                       ByRef cboSubCat As DrateTix.FMerge_LookUp, ByRef dgvOCITranx As DrateTix.FMerge_DataGridViewEntry, _
                                       ByRef dgvSOCIETranx As DrateTix.FMerge_DataGridViewEntry, ByRef dgvPYAdj As DrateTix.FMerge_DataGridViewEntry, _

@@ -38,7 +38,7 @@ Partial Public Class clsTrxSOCIEEntry
         '------------------------
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                      ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                      ByRef cboMainCat As DrateTix.FMerge_LookUp, ByRef dgvOCITranx As DrateTix.FMerge_DataGridViewEntry, _
                                      ByRef dgvSOCIETranx As DrateTix.FMerge_DataGridViewEntry, ByRef dgvPYAdj As DrateTix.FMerge_DataGridViewEntry, _

@@ -12,7 +12,7 @@ Partial Public Class clsTrxSOCIEEntry : Inherits clsData
     ''' equity movement, prior-year adjustment and transfer grids, and the profit or loss box. Each
     ''' grid is cleared before it is refilled. Returns True when every step completes.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sFinCode As String, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, _
                                       ByRef dgvSummary As DrateTix.FMerge_DataGridView_Ext, _
                                       ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                       ByRef cboEntity As DrateTix.FMerge_LookUp, _

@@ -58,7 +58,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
     ''' Sets up the grid and period through the overload below, then the batch, sub group, entity
     ''' and allocate segment lookups.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp, _
                                  ByRef lblPeriod As Label, ByRef cboBatch As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, _
                                  ByRef cboEntity As FMerge_LookUp, ByRef cboGrpAllocateSegment As FMerge_LookUp, _
                                  ByRef cboEntityAllocateSegment As FMerge_LookUp) As Boolean
@@ -115,7 +115,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
     ''' columns are also looked up by index, with index 3 opening the grouping lookup in
     ''' gf_DatagridLookupColumn, so their order must not change.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp, _
                                  ByRef lblPeriod As Label) As Boolean
         Try
             pgTransactionYearType = TransactionYearType
@@ -255,7 +255,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
 
 #Region "Validate Data Entered Functions"
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef dgvDetails As FMerge_DataGridViewEntry, _
                                 ByRef cboBatch As FMerge_LookUp, _
                                 ByRef cboPeriod As FMerge_LookUp, _
@@ -323,7 +323,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
     ''' selected. Each non-All row needs a grouping, and no closing COA may be shared. The batch
     ''' must hold one sub group or only entities.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                             ByRef dgvDetails As FMerge_DataGridViewEntry, _
                             ByRef cboPeriod As FMerge_LookUp) As Boolean
 
@@ -497,7 +497,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
     ''' is deleted, then one main row and one detail row per selected grid row are inserted. The
     ''' Delete audit entry is written only when the name already exists.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
                                   ByRef cboBatch As FMerge_LookUp, _
                                   ByRef cboPeriod As FMerge_LookUp, _
                                   ByRef txtAggregateCode As FMerge_TextBox, _
@@ -671,7 +671,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
     ''' batch exists and leaves the controls untouched. bBatchValidate is returned ByRef: True when
     ''' the batch was found, False otherwise.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
                                   ByRef cboBatch As FMerge_LookUp, _
                                   ByRef chkAll As CheckBox, _
                                   ByRef txtAggregateCode As FMerge_TextBox, _

@@ -40,7 +40,7 @@ Public Class clsTrxSmallBalEliBatch
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
         ByRef lblPeriod As System.Windows.Forms.Label, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, _
         ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboExclList As DrateTix.FMerge_LookUp, ByRef cboAccType As DrateTix.FMerge_LookUp, _
         ByRef cboGrpAllocateSegment As DrateTix.FMerge_LookUp, ByRef cboEntityAllocateSegment As DrateTix.FMerge_LookUp) As Boolean
@@ -106,7 +106,7 @@ Public Class clsTrxSmallBalEliBatch
     ''' elsewhere (Entity, Etype, Remark, Progress, Status, Select), so their names must stay as
     ''' they are.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
     ByRef lblPeriod As System.Windows.Forms.Label) As Boolean
 
         Dim lDataset As System.Data.DataSet
@@ -208,7 +208,7 @@ Public Class clsTrxSmallBalEliBatch
     ''' The group lookup offers segments 1 and 3 and defaults to 3. The entity lookup offers 1, 2
     ''' and 3 and defaults to 2.
     ''' </summary>
-    Private Function gf_IntializeForm(ByRef cboAllocateSegment As DrateTix.FMerge_LookUp, ByRef blnEntity As Boolean) As Boolean
+    Private Overloads Function gf_IntializeForm(ByRef cboAllocateSegment As DrateTix.FMerge_LookUp, ByRef blnEntity As Boolean) As Boolean
         Dim strAllocateSegmentValue As String
 
         Try
@@ -240,7 +240,7 @@ Public Class clsTrxSmallBalEliBatch
     ''' Refreshes the posting account lookup for the chosen account type. It also resets the default
     ''' account and the aggregate text.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboAccType As DrateTix.FMerge_LookUp, ByRef cboPostAccCode As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboAccType As DrateTix.FMerge_LookUp, ByRef cboPostAccCode As DrateTix.FMerge_LookUp, _
                                      ByRef txtAggregateCode2 As DrateTix.FMerge_TextBox) As Boolean
         Dim strMisAcc, strMisAcc_Open As String
         Dim lDataSet As System.Data.DataSet
@@ -311,7 +311,7 @@ Public Class clsTrxSmallBalEliBatch
     ''' Checks the header fields in screen order, stops at the first failure and marks only that
     ''' control. The batch name is required only when saving.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
         ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboExclList As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
         ByRef sType As String, ByRef cboAccType As DrateTix.FMerge_LookUp, ByRef cboPostAccCode As DrateTix.FMerge_LookUp, _
         ByRef txtAggregateCode2 As DrateTix.FMerge_TextBox, ByRef cboGrpAllocateSegment As DrateTix.FMerge_LookUp, _
@@ -454,7 +454,7 @@ Terminate:
     ''' Checks the period and the grid selection. It also resets each row's Status, Progress and
     ''' colour first, so old results are cleared even when validation fails.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
                                 ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
         Dim I As Integer
         Dim lDataSet As System.Data.DataSet
@@ -528,7 +528,7 @@ Terminate:
         End Try
     End Function
 
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, _
         ByRef cboExclList As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef txtAggregateCode As DrateTix.FMerge_TextBox, _
         ByRef cboAccType As DrateTix.FMerge_LookUp, ByRef cboPostAccCode As DrateTix.FMerge_LookUp, ByRef txtMinThres As DrateTix.FMerge_NumberBox, _
         ByRef txtMaxThres As DrateTix.FMerge_NumberBox, ByRef sFormName As String, ByRef cboGrpAllocateSegment As DrateTix.FMerge_LookUp, _
@@ -664,7 +664,7 @@ Terminate:
     ''' Loads the batch named in cboBatch into the header controls and ticks the matching grid rows.
     ''' In a reloaded batch, only the ticked rows stay visible. Exceptions are swallowed.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, _
         ByRef cboExclList As DrateTix.FMerge_LookUp, ByRef chkAll As System.Windows.Forms.CheckBox, ByRef txtAggregateCode As DrateTix.FMerge_TextBox, _
         ByRef cboAccType As DrateTix.FMerge_LookUp, ByRef cboPostAccCode As DrateTix.FMerge_LookUp, ByRef txtMinThres As DrateTix.FMerge_NumberBox, _
         ByRef txtMaxThres As DrateTix.FMerge_NumberBox, ByRef cboGrpAllocateSegment As DrateTix.FMerge_LookUp, _

@@ -50,7 +50,7 @@ Public Class clsTrxSysTBBatch
     ''' Binds the entity, group, batch and period lookups, all filtered to the current
     ''' clsData.GroupId. Any exception is reported and the function returns False.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
         Try
             pgTransactionYearType = clsData.TransactionYearType
             With cboEntity
@@ -95,7 +95,7 @@ Public Class clsTrxSysTBBatch
     ''' <summary>
     ''' Clears progress and status on every row before a new run.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
         Try
             Dim iRecord As Integer
 
@@ -220,7 +220,7 @@ Public Class clsTrxSysTBBatch
     ''' again, all inside one transaction. Any failure or exception rolls back the whole save,
     ''' including the delete.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As String, ByRef strBatchName As String, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As String, ByRef strBatchName As String, ByRef sFormName As String) As Boolean
         Try
             Dim iCount As Integer
             Dim sqlGroup As New System.Data.SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
@@ -327,7 +327,7 @@ Public Class clsTrxSysTBBatch
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef btnBrowse As Button, Optional ByVal sType As String = "Save") As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef btnBrowse As Button, Optional ByVal sType As String = "Save") As Boolean
         Try
             gf_Validate = True
             ErrorProvider.Clear()
@@ -395,7 +395,7 @@ Public Class clsTrxSysTBBatch
     ''' Fails when the location is blank or CheckFolderExists reports it missing. Only the blank
     ''' case moves focus.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox) As Boolean
         Try
             gf_Validate = True
             ErrorProvider.Clear()
@@ -444,7 +444,7 @@ Public Class clsTrxSysTBBatch
     ''' grid untouched. Otherwise it loads the batch into the grid and sets bBatchValidate to
     ''' whether the batch was found.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef chkAll As CheckBox, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef chkAll As CheckBox, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
         Try
             'retrieve record
             Dim sqlGroup As New System.Data.SqlClient.SqlParameter("@Group_Code", SqlDbType.Int)

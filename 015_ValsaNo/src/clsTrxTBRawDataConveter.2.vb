@@ -205,7 +205,7 @@ Partial Public Class clsTrxTBRawDataConveter
     ''' <summary>
     ''' RETRIEVE RECORD BASED ON SELECTED BATCHNAME
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef sformName As String, ByRef chkAll As System.Windows.Forms.CheckBox, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef txtExportLocation As DrateTix.FMerge_TextBox,
+    Public Overloads Function gf_RetrieveRecord(ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef sformName As String, ByRef chkAll As System.Windows.Forms.CheckBox, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef txtExportLocation As DrateTix.FMerge_TextBox,
                                       ByRef chkSameAsImport As System.Windows.Forms.CheckBox, ByRef btnBrowseExport As System.Windows.Forms.Button, ByRef txtStartRow As DrateTix.FMerge_NumberBox, ByRef txtAccCode As DrateTix.FMerge_TextBox,
                                       ByRef txtDesc As DrateTix.FMerge_TextBox, ByRef txtDr As DrateTix.FMerge_TextBox, ByRef txtCr As DrateTix.FMerge_TextBox,
                                       ByRef txtPrefix As DrateTix.FMerge_TextBox, ByRef chkExcludeZeroAmtNotRE As System.Windows.Forms.CheckBox, ByRef chkDoNotExport As System.Windows.Forms.CheckBox, ByRef txtMinThres As DrateTix.FMerge_NumberBox,

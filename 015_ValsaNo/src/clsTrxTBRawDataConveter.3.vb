@@ -534,7 +534,7 @@ Partial Public Class clsTrxTBRawDataConveter
     ''' Rechecks the Select cell, resets progress to 0, then runs the setup checks and the import
     ''' rules for this entity. Returns False and colours the status on any failure.
     ''' </summary>
-    Private Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                  ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                  ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                  ByRef intRow As Integer, _
@@ -604,7 +604,7 @@ Partial Public Class clsTrxTBRawDataConveter
     ''' entity. An exception is swallowed: the result is False if it is thrown before the True
     ''' assignment, otherwise the last value assigned.
     ''' </summary>
-    Private Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                  ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                  ByRef sEntityCode As String) As Boolean
 

@@ -13,7 +13,7 @@ Partial Public Class clsTrxTBRawDataConveter
     ''' row and for any failed step; the Status cell tells the two apart. On full success Progress
     ''' grows by 8+10+10+8+10+4+4+2 = 56.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef TBDataset As DataSet, ByRef cboPeriod As FMerge_LookUp, ByRef intRow As Integer, ByRef sTBType As String, ByRef sFileName As String, ByRef strExportLocation As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef TBDataset As DataSet, ByRef cboPeriod As FMerge_LookUp, ByRef intRow As Integer, ByRef sTBType As String, ByRef sFileName As String, ByRef strExportLocation As String) As Boolean
         Dim blnSuccess As Boolean
         Dim sEntityCode As String
         Dim sPeriodCode As String

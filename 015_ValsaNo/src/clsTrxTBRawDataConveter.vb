@@ -39,7 +39,7 @@ Partial Public Class clsTrxTBRawDataConveter
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef sFormName As String) As Boolean
         Try
             pgTransactionYearType = TransactionYearType
             Dim spGroupParam As New SqlParameter("@Group_Code", SqlDbType.Int)
@@ -153,7 +153,7 @@ Partial Public Class clsTrxTBRawDataConveter
     ''' Validates one action named by sType ("Save", "Process" or "Export"). It stops at the first
     ''' failing field and returns False, with the message on that control.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
                                 ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                 ByRef txtExportLocation As DrateTix.FMerge_TextBox, ByRef txtStartRow As DrateTix.FMerge_NumberBox, ByRef txtAccCode As DrateTix.FMerge_TextBox, ByRef txtDesc As DrateTix.FMerge_TextBox, ByRef txtDr As DrateTix.FMerge_TextBox, ByRef txtCr As DrateTix.FMerge_TextBox, ByRef txtPrefix As DrateTix.FMerge_TextBox, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef btnBrowseExport As Button, ByRef btnBrowseImport As Button, ByRef sType As String, ByRef txtMinThres As DrateTix.FMerge_NumberBox, ByRef txtMaxThres As DrateTix.FMerge_NumberBox, ByRef chkUseTBFormatProfile As CheckBox) As Boolean
         Try
@@ -360,7 +360,7 @@ Partial Public Class clsTrxTBRawDataConveter
     ''' This overload serves both the import and the export folders. A blank path marks the text
     ''' box, while a folder that does not exist marks the browse button.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef btnBrowseImport As Button) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef btnBrowseImport As Button) As Boolean
 
         Try
             gf_Validate = True

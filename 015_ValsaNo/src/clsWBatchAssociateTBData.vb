@@ -56,7 +56,7 @@ Public Class clsWBatchAssociateTBData
     ''' Each lookup is configured only when it is passed in, and every list is limited to the
     ''' current GroupId.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboBatch As FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboBatch As FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
 
         Try
             pgTransactionYearType = clsData.TransactionYearType
@@ -111,7 +111,7 @@ Public Class clsWBatchAssociateTBData
     ''' Resets progress and status before a new run. The Columns.Count &gt; 8 guard skips grids that
     ''' do not yet have the columns added by gf_dgvInitialize, which these lines write by name.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp) As Boolean
         Try
 
             If dgvSummary.Rows.Count > 0 Then
@@ -227,7 +227,7 @@ Public Class clsWBatchAssociateTBData
     ''' and one detail row per ticked entity are inserted. If no row is ticked, the commit leaves
     ''' the batch deleted and nothing inserted.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
                                   ByRef txtImportLocation As String, _
                                   ByRef strBatchName As String, _
                                   ByRef sFormName As String) As Boolean
@@ -350,7 +350,7 @@ Public Class clsWBatchAssociateTBData
     ''' when sType is "Save". The location, the period and at least one ticked entity are always
     ''' required.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef txtImportLocation As DrateTix.FMerge_TextBox, _
                                 ByRef dgvDetail As FMerge_DataGridViewEntry, _
                                 ByRef cboBatch As FMerge_LookUp, _
@@ -423,7 +423,7 @@ Public Class clsWBatchAssociateTBData
     ''' <summary>
     ''' The location must be non-blank and an existing folder.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef txtImportLocation As DrateTix.FMerge_TextBox) As Boolean
         Try
             gf_Validate = True
@@ -488,7 +488,7 @@ Public Class clsWBatchAssociateTBData
     ''' whether the batch has rows and touches no control. Otherwise bBatchValidate becomes True
     ''' when the batch has rows and False when it does not.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
                                       ByRef txtImportLocation As DrateTix.FMerge_TextBox, _
                                       ByRef cboBatch As FMerge_LookUp, _
                                       ByRef chkAll As CheckBox, _

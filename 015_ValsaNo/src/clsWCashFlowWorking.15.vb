@@ -127,7 +127,7 @@ Partial Public Class clsWCashFlowWorking
     '----------------------------------------------------------------------------------------
     'SAVE ADJUSTED FOREX MANUAL KEY IN TO NEW COLUMN
     '----------------------------------------------------------------------------------------
-    Private Function gf_SaveRecord(ByRef sFinCashFlowCode As String, _
+    Private Overloads Function gf_SaveRecord(ByRef sFinCashFlowCode As String, _
                                 ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                 ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                 ByRef cboPeriod As DrateTix.FMerge_LookUp, _

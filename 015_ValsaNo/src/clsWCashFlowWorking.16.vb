@@ -32,7 +32,7 @@ Partial Public Class clsWCashFlowWorking
     ''' the ByRef arguments. If no table or no row comes back, the arguments keep the values the
     ''' caller passed in. In gf_DeleteRecord those are empty strings.
     ''' </summary>
-    Private Function gf_RetrieveRecord(ByRef sFinCode As String, _
+    Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, _
                                           ByRef sFinPeriodCode As String, _
                                           ByRef sFiscalPeriod As String, _
                                           ByRef sMainCategoryCode As String, _
@@ -103,7 +103,7 @@ Partial Public Class clsWCashFlowWorking
     ''' removed. With bAll True the detail rows, an audit trail entry and the main row are handled
     ''' in one transaction. Returns False on audit failure or any exception.
     ''' </summary>
-    Public Function gf_DeleteRecord(ByRef sFin_CashFlow_Working_Code As String, _
+    Public Overloads Function gf_DeleteRecord(ByRef sFin_CashFlow_Working_Code As String, _
                                         ByRef bAll As Boolean, _
                                         ByRef sFormName As String) As Boolean
 

@@ -19,7 +19,7 @@ Partial Public Class clsWCashFlowWorking
     ''' rows emptied, then its columns replaced, so calling this again on grids that already hold
     ''' data leaves the same layout as a first call.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgCFMv1Top As FMerge_DataGridViewEntry, ByRef dgCFMv2Top As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_IntializeForm(ByRef dgCFMv1Top As FMerge_DataGridViewEntry, ByRef dgCFMv2Top As FMerge_DataGridViewEntry, _
                                      ByRef dgCFTrf1Top As FMerge_DataGridViewEntry, ByRef dgCFTrf2Top As FMerge_DataGridViewEntry, _
                                      ByRef dgCFTrf3Top As FMerge_DataGridViewEntry, ByRef dgCFTrf3Bottom As FMerge_DataGridViewEntry, _
                                      ByRef dgCFNonCash1 As FMerge_DataGridViewEntry, ByRef dgCFNonCash2 As FMerge_DataGridViewEntry, _

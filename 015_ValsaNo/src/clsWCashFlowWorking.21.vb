@@ -14,7 +14,7 @@ Partial Public Class clsWCashFlowWorking
     ''' <summary>
     ''' Intialize form
     ''' </summary>
-    Private Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, _
+    Private Overloads Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, _
                                       ByRef sFinYearCode As String, _
                                       ByRef sFiscalYear As String, _
                                       ByRef sFinPeriodCode As String, _

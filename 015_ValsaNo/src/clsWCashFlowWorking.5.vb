@@ -18,7 +18,7 @@ Partial Public Class clsWCashFlowWorking
     ''' and all other cells keep the grid's own defaults. Types 2 and 3 match none of the type
     ''' blocks below, so only entity and amount columns are filled for them.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sFin_CashFlow_Working_Code As String, ByRef iType As Integer, ByRef dgDataGrid As FMerge_DataGridViewEntry, ByRef bIsGroupLevel As Boolean) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef sFin_CashFlow_Working_Code As String, ByRef iType As Integer, ByRef dgDataGrid As FMerge_DataGridViewEntry, ByRef bIsGroupLevel As Boolean) As Boolean
         Try
             Dim lDataSet As DataSet
             Dim lDataTable As DataTable
@@ -200,7 +200,7 @@ Partial Public Class clsWCashFlowWorking
         End Try
     End Function
 
-    Private Function gf_RetrieveRecord(ByRef sFin_CashFlow_Working_Code As String, _
+    Private Overloads Function gf_RetrieveRecord(ByRef sFin_CashFlow_Working_Code As String, _
                          ByRef iType As Integer, _
                          ByRef lDataSet As DataSet) As Boolean
         Try

@@ -118,7 +118,7 @@ Partial Public Class clsWCashFlowWorking
     ' Date          Version        By               Reason
     ' 29/02/2008    1.0.0                           First Created
     ' -----------------------------------------------
-    Private Function gf_RetrieveRecord(ByRef sProcName As String, _
+    Private Overloads Function gf_RetrieveRecord(ByRef sProcName As String, _
                                         ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                         ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                         ByRef cboPeriod As DrateTix.FMerge_LookUp, _
@@ -197,7 +197,7 @@ Partial Public Class clsWCashFlowWorking
         End Try
     End Function
 
-    Private Function gf_RetrieveRecord(ByRef sProcName As String, _
+    Private Overloads Function gf_RetrieveRecord(ByRef sProcName As String, _
                                         ByRef cboGroup As DrateTix.FMerge_LookUp, _
                                         ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                         ByRef cboPeriod As DrateTix.FMerge_LookUp, _
@@ -380,7 +380,7 @@ Partial Public Class clsWCashFlowWorking
     ' Date          Version        By               Reason
     ' 16/03/2010    1.0.0                           First Created
     ' -----------------------------------------------
-    Public Function gf_RetrieveRecord(ByRef sFin_CashFlow_Working_Code As String, ByRef txtAdjustedForexManual As FMerge_NumberBox) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef sFin_CashFlow_Working_Code As String, ByRef txtAdjustedForexManual As FMerge_NumberBox) As Boolean
         Dim sSQL As String
         Dim dsWCF As DataSet
 
@@ -423,7 +423,7 @@ Partial Public Class clsWCashFlowWorking
     ' Date          Version        By               Reason
     ' 16/03/2010    1.0.0                           First Created
     ' -----------------------------------------------
-    Public Function gf_RetrieveRecord(ByRef sFin_CashFlow_Working_Code As String, ByRef cboTransactionDesc As DrateTix.FMerge_LookUp, ByRef txtAmount As FMerge_NumberBox, ByRef blnShowObj As Boolean, ByRef txtVariance As FMerge_NumberBox) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef sFin_CashFlow_Working_Code As String, ByRef cboTransactionDesc As DrateTix.FMerge_LookUp, ByRef txtAmount As FMerge_NumberBox, ByRef blnShowObj As Boolean, ByRef txtVariance As FMerge_NumberBox) As Boolean
         Dim sSQL As String
         Dim dsWCF As DataSet
 

@@ -83,7 +83,7 @@ Partial Public Class clsWCashFlowWorking
     End Function
 #End Region
 
-    Public Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As System.Windows.Forms.Label, _
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As System.Windows.Forms.Label, _
                                      ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef cboMainCat As FMerge_LookUp, ByRef cboCashFlowHeader As FMerge_LookUp) As Boolean
 
         ' Any exception is caught and dropped, so a failure leaves the remaining lookups

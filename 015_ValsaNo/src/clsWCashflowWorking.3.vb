@@ -8,7 +8,7 @@ Partial Public Class clsWCashFlowWorking
    ''' debit and credit accounts, and 3 is by entity with accounts and rate columns. Any other
    ''' value leaves the columns untouched and only applies the settings at the end.
    ''' </summary>
-   Public Function gf_IntializeForm(ByRef iType As Integer, ByRef dgBottom As DrateTix.FMerge_DataGridViewEntry) As Boolean
+   Public Overloads Function gf_IntializeForm(ByRef iType As Integer, ByRef dgBottom As DrateTix.FMerge_DataGridViewEntry) As Boolean
        Try
            If (iType = 0) Then
                ' UseColumnTextForButtonValue makes every cell in the column show "Post". The
@@ -317,7 +317,7 @@ Partial Public Class clsWCashFlowWorking
    ''' This overload is chosen by its argument types. It binds the level-four accounts of the
    ''' selected sub-category to the grid.
    ''' </summary>
-   Public Function gf_IntializeForm(ByRef cboSubCategory As DrateTix.FMerge_LookUp, ByRef dgSubCatDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
+   Public Overloads Function gf_IntializeForm(ByRef cboSubCategory As DrateTix.FMerge_LookUp, ByRef dgSubCatDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
        Try
            Dim SQL As String
            Dim ds As New DataSet

@@ -145,7 +145,7 @@ Public Class clsW_BatchOCIForexOnMinorityInterest
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                  ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef txtAggregateCode As DrateTix.FMerge_TextBox, ByRef sFormName As String, Optional ByVal sType As String = "Save") As Boolean
 
         Dim intCount, intCount2 As Integer
@@ -290,7 +290,7 @@ Public Class clsW_BatchOCIForexOnMinorityInterest
     End Function
 
 
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef strBatchName As String, ByRef txtAggregate As DrateTix.FMerge_TextBox, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef strBatchName As String, ByRef txtAggregate As DrateTix.FMerge_TextBox, ByRef sFormName As String) As Boolean
 
         Dim strQuery As String
         Dim intResult, intBatchCount As Integer
@@ -402,7 +402,7 @@ Public Class clsW_BatchOCIForexOnMinorityInterest
 
     End Function
 
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef txtAggregate As DrateTix.FMerge_TextBox, ByRef sFormName As String, ByRef chkAll As CheckBox, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef txtAggregate As DrateTix.FMerge_TextBox, ByRef sFormName As String, ByRef chkAll As CheckBox, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
 
         Dim dsCheck As DataSet
         Dim dtCheck As DataTable

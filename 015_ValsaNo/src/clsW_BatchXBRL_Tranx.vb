@@ -50,7 +50,7 @@ Public Class clsW_BatchXBRL_Tranx
     ''' </summary>
     ''' <returns>Boolean</returns>
     ''' <remarks>None</remarks>
-    Public Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, _
                                     ByRef cboBatch As FMerge_LookUp, _
                                     ByRef cboXBRLSet As FMerge_LookUp, _
                                     ByRef lblPeriod As Label) As Boolean
@@ -89,7 +89,7 @@ Public Class clsW_BatchXBRL_Tranx
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboXBRLSet As FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboXBRLSet As FMerge_LookUp, _
                                      ByRef chkBS As CheckBox, _
                                      ByRef chkIS As CheckBox) As Boolean
         Dim strMethodBS As String = "0"
@@ -249,7 +249,7 @@ Public Class clsW_BatchXBRL_Tranx
 
     End Function
 
-    Public Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
                                   ByRef txtImportLocation As String, _
                                   ByRef strBatchName As String, _
                                   ByRef cboXBRLSet As FMerge_LookUp, _
@@ -380,7 +380,7 @@ Public Class clsW_BatchXBRL_Tranx
     ''' </summary>
     ''' <returns>Boolean</returns>
     ''' <remarks>None</remarks>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As FMerge_TextBox, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As FMerge_TextBox, _
                                 ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, _
                                 ByRef cboXBRLSet As FMerge_LookUp, ByRef chkBS As CheckBox, ByRef chkIS As CheckBox, ByRef chkOCI As CheckBox, ByRef chkSOCIE As CheckBox, ByRef chkNTFS As CheckBox, _
                                 ByRef btnBrowse As Button, _
@@ -599,7 +599,7 @@ Public Class clsW_BatchXBRL_Tranx
     ''' </summary>
     ''' <returns>Boolean</returns>
     ''' <remarks>None</remarks>
-    Public Function gf_Validate(ByRef lDataSet As DataSet, ByRef sLevelOfRoundingDesc As String, _
+    Public Overloads Function gf_Validate(ByRef lDataSet As DataSet, ByRef sLevelOfRoundingDesc As String, _
                                 ByRef cboPeriod As FMerge_LookUp, ByRef chkPrecedingYr As CheckBox, _
                                 ByRef sCurrentYearStartDate As String, ByRef sCurrentEndDate As String, _
                                 ByRef sPreviousYearStartDate As String, ByRef sPreviousYearEndDate As String, ByRef sErrorMsg As String) As Boolean
@@ -701,7 +701,7 @@ Public Class clsW_BatchXBRL_Tranx
 
     End Function
 
-    Public Function gf_RetrieveRecord(ByRef cboPeriod As FMerge_LookUp, ByRef chkPrecedingYr As CheckBox, _
+    Public Overloads Function gf_RetrieveRecord(ByRef cboPeriod As FMerge_LookUp, ByRef chkPrecedingYr As CheckBox, _
                                       ByRef sCurrentYearStartDate As String, ByRef sCurrentEndDate As String, _
                                       ByRef sPreviousYearStartDate As String, ByRef sPreviousYearEndDate As String) As Boolean
         Dim dsPeriod As DataSet
@@ -780,7 +780,7 @@ Public Class clsW_BatchXBRL_Tranx
         End Try
     End Function
 
-    Public Function gf_RetrieveRecord(ByRef cboXBRLSet As FMerge_LookUp, ByRef sCurrencyCode As String) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef cboXBRLSet As FMerge_LookUp, ByRef sCurrencyCode As String) As Boolean
         Dim strSQL As String
         Dim dsResult As DataSet
 
@@ -812,7 +812,7 @@ Public Class clsW_BatchXBRL_Tranx
         End Try
     End Function
 
-    Private Function gf_RetrieveRecord(ByRef sObreRixSource As String, ByRef cboXBRLSet As FMerge_LookUp, ByRef iDataCount As Integer) As Boolean
+    Private Overloads Function gf_RetrieveRecord(ByRef sObreRixSource As String, ByRef cboXBRLSet As FMerge_LookUp, ByRef iDataCount As Integer) As Boolean
         Dim strSQL As String
         Dim dsResult As DataSet
 
@@ -880,7 +880,7 @@ Public Class clsW_BatchXBRL_Tranx
     ''' </summary>
     ''' <returns>Boolean</returns>
     ''' <remarks>None</remarks>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef txtImportLocation As FMerge_TextBox, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef txtImportLocation As FMerge_TextBox, _
                                         ByRef cboBatch As FMerge_LookUp, ByRef cboXBRLSet As FMerge_LookUp, ByRef chkPrecedingYr As CheckBox, _
                                         ByRef chkBS As CheckBox, ByRef chkIS As CheckBox, ByRef chkOCI As CheckBox, ByRef chkSOCIE As CheckBox, ByRef chkNotes As CheckBox, _
                                         ByRef chkSelectAllXBRL As CheckBox, ByRef chkAll As CheckBox, _

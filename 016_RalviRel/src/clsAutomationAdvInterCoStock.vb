@@ -59,7 +59,7 @@ Partial Public Class clsAutomationAdvInterCoStock
 
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, _
                                 ByRef blnImport As Boolean, _
                                 ByRef chkDefaultName As CheckBox, _

@@ -67,7 +67,7 @@ Public Class clsAutomationCFSub
     ''' The location is always required. The file name is required only when exporting (blnImport
     ''' False) with the default-name box cleared.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, _
                                 ByRef blnImport As Boolean, _
                                 ByRef chkDefaultName As CheckBox, _

@@ -97,7 +97,7 @@ Public Class clsAutomationCFTranDesc
     ''' blnImport picks the rule set: an import needs at least one of the three checkboxes, and an
     ''' export needs a file name unless the default name is ticked.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, ByRef chkCFTranDesc As System.Windows.Forms.CheckBox, ByRef chkSubCat As System.Windows.Forms.CheckBox, ByRef chkAsignSubCat As System.Windows.Forms.CheckBox, ByRef blnImport As Boolean, ByRef chkDefaultName As System.Windows.Forms.CheckBox, ByRef txtFileName As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, ByRef chkCFTranDesc As System.Windows.Forms.CheckBox, ByRef chkSubCat As System.Windows.Forms.CheckBox, ByRef chkAsignSubCat As System.Windows.Forms.CheckBox, ByRef blnImport As Boolean, ByRef chkDefaultName As System.Windows.Forms.CheckBox, ByRef txtFileName As DrateTix.FMerge_TextBox) As Boolean
         Try
             gf_Validate = True
 

@@ -114,7 +114,7 @@ Partial Public Class clsAutomationCOA
 
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, ByRef chkL2Code As CheckBox, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, ByRef chkL2Code As CheckBox, _
                                 ByRef chkL3Code As CheckBox, ByRef chkL4Code As CheckBox, ByRef chkSubCat As CheckBox, ByRef pnlCheckBox As Panel, _
                                 ByRef blnImport As Boolean, ByRef chkDefaultName As CheckBox, ByRef txtFileName As DrateTix.FMerge_TextBox) As Boolean
         Try

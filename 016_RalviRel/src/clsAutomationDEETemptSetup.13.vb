@@ -15,7 +15,7 @@ Partial Public Class clsAutomationDEETemptSetup
     ''' Fills the ByRef outputs from the first row matching the current group and template code. If
     ''' nothing matches, the outputs keep the values they came in with.
     ''' </summary>
-    Private Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sCode As String, ByRef sDataSourceCode As String, ByRef sDataSourceDesc As String, _
+    Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sCode As String, ByRef sDataSourceCode As String, ByRef sDataSourceDesc As String, _
                                        ByRef sDataFormatCode As String, ByRef sDataFormatDesc As String) As Boolean
         Dim dDataSet As DataSet
         Dim sSQL As String
@@ -65,7 +65,7 @@ Partial Public Class clsAutomationDEETemptSetup
     ''' Deletes the detail rows of one template through the stored procedure. An empty code exits at
     ''' once and returns False without calling it.
     ''' </summary>
-    Private Function gf_DeleteRecord(ByRef sFinCode As String) As Boolean
+    Private Overloads Function gf_DeleteRecord(ByRef sFinCode As String) As Boolean
 
         Dim sStoredProcedure As String
         Dim txCode As SqlParameter

@@ -65,7 +65,7 @@ Partial Public Class clsAutomationDEETemptSetup
     ''' Checks the export or import settings and marks the first invalid field. The file location is
     ''' checked before the file name, and the file name is only checked when exporting.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, ByRef blnImport As Boolean, ByRef chkDefaultName As System.Windows.Forms.CheckBox, ByRef txtFileName As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, ByRef blnImport As Boolean, ByRef chkDefaultName As System.Windows.Forms.CheckBox, ByRef txtFileName As DrateTix.FMerge_TextBox) As Boolean
         Try
             Dim blnValidate As Boolean = True
             ' Clears markers from an earlier run so only the current error shows beside its field.

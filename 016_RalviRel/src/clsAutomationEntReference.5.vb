@@ -421,7 +421,7 @@ Partial Public Class clsAutomationEntReference
         End Try
     End Function
 
-    Private Function gf_SaveRecord(ByRef dtblRefEntity As DataTable, ByRef dtblBizSeg As DataTable, ByRef dtblCL As DataTable, ByRef dtblCA As DataTable) As Boolean
+    Private Overloads Function gf_SaveRecord(ByRef dtblRefEntity As DataTable, ByRef dtblBizSeg As DataTable, ByRef dtblCL As DataTable, ByRef dtblCA As DataTable) As Boolean
         Try
             'Default
             gf_SaveRecord = True

@@ -4,7 +4,7 @@ Partial Public Class clsAutomationEntReference
     Inherits clsData
 
 
-    Private Function gf_SaveRecord(ByRef sFinCode As String, _
+    Private Overloads Function gf_SaveRecord(ByRef sFinCode As String, _
                               ByRef sCode As String, _
                               ByRef sDesc As String, _
                               ByRef sShortSec As String, _

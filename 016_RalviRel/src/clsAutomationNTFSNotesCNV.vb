@@ -99,7 +99,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     ' Description   :To validate input values
     'Created On - 1 Sept 2014
     '===========================================================
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef txtDefaultLoc As FMerge_TextBox, _
                                 ByRef blnImport As Boolean, _
                                 ByRef chkDefaultName As CheckBox, _

@@ -56,7 +56,7 @@ Public Class clsAutomationNTFSSub
     ''' default name is not ticked. Old markers are cleared first so only the current problem is
     ''' shown.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                 ByRef txtDefaultLoc As FMerge_TextBox, _
                                 ByRef blnImport As Boolean, _
                                 ByRef chkDefaultName As System.Windows.Forms.CheckBox, _

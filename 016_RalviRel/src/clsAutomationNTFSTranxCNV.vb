@@ -54,7 +54,7 @@ Public Class clsAutomationNTFSTranxCNV
 
 #Region "NTFS Conversion Rule Setup CNV"
 #Region "Standard functions used in other function"
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtDefaultLoc As FMerge_TextBox, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtDefaultLoc As FMerge_TextBox, _
         ByRef blnImport As Boolean, ByRef chkDefaultName As CheckBox, ByRef txtFileName As FMerge_TextBox) As Boolean
         '------------------------------------------------------------------------
         ' Process: Validation

@@ -63,7 +63,7 @@ Public Class clsAutomationOCITranx
 
 #Region "Validation and Processing Procedure"
     'This should be part of Button Validation @ mdiform
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, ByRef blnImport As Boolean, ByRef chkDefaultName As CheckBox, ByRef txtFileName As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, ByRef blnImport As Boolean, ByRef chkDefaultName As CheckBox, ByRef txtFileName As DrateTix.FMerge_TextBox) As Boolean
         ' Checks stop at the first failure, so only one field is marked at a time.
         Try
             gf_Validate = True

@@ -99,7 +99,7 @@ Public Class clsAutomationSOCIESub
     ''' </summary>
     ''' <returns>Boolean - if false then the validation is fail, else the validation is success</returns>
     ''' <remarks></remarks>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, ByRef blnImport As Boolean, ByRef chkDefaultName As CheckBox, ByRef txtFileName As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtDefaultLoc As DrateTix.FMerge_TextBox, ByRef blnImport As Boolean, ByRef chkDefaultName As CheckBox, ByRef txtFileName As DrateTix.FMerge_TextBox) As Boolean
 
         ' Import needs only the location box, which holds the full workbook path. Export treats it
         ' as a folder and also needs a file name. The first failing check flags its control and

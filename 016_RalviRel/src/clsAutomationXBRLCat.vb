@@ -43,7 +43,7 @@ Public Class clsAutomationXBRLCat
 
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboXBRLSet As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboXBRLSet As FMerge_LookUp) As Boolean
         Try
             With cboXBRLSet
                 .ConnectionString = strConnection
@@ -57,7 +57,7 @@ Public Class clsAutomationXBRLCat
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboXBRLSet As FMerge_LookUp, ByRef txtDefaultLoc As FMerge_TextBox, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboXBRLSet As FMerge_LookUp, ByRef txtDefaultLoc As FMerge_TextBox, _
                                 ByRef blnImport As Boolean, ByRef chkDefaultName As CheckBox, ByRef txtFileName As FMerge_TextBox) As Boolean
 
         Try

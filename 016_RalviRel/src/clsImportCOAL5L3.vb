@@ -30,7 +30,7 @@ Public Class clsImportCOAL5L3
     ''' <summary>    
     ''' This Function is used validate user entry          
     ''' </summary>    
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                 ByRef txtImportLocation As DrateTix.FMerge_TextBox, _
                                 ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                 ByRef dgExcel As DrateTix.FMerge_DataGridViewEntry, _

@@ -13,7 +13,7 @@ Partial Public Class clsImportJournalTool
     ''' falls in a year-locked period. Every failing row is logged, not just the first one, and the
     ''' result is False if any row failed.
     ''' </summary>
-    Private Function gf_Validate(ByRef dtblJournalMain As DataTable, ByRef lExcelDataset As DataSet, ByRef sOrWorksheetName As String, ByRef tblErrorLog As DataTable, ByRef chkOverwrite As CheckBox) As Boolean
+    Private Overloads Function gf_Validate(ByRef dtblJournalMain As DataTable, ByRef lExcelDataset As DataSet, ByRef sOrWorksheetName As String, ByRef tblErrorLog As DataTable, ByRef chkOverwrite As CheckBox) As Boolean
         Try
             gf_Validate = True
 
@@ -119,7 +119,7 @@ Partial Public Class clsImportJournalTool
     ''' flag, commit. The row must already have been through gf_Validate so that Fin_JournalCode is
     ''' filled.
     ''' </summary>
-    Private Function gf_SaveRecord(ByRef iRowIndex As Integer, ByRef dtblJournalMain As DataTable, ByRef dtblJournalDetail As DataTable, ByRef lExcelDataset As DataSet, ByRef sOrWorksheetName As String, ByRef tblErrorLog As DataTable, ByRef chkOverwrite As CheckBox, ByRef dtDate As DateTimePicker) As Boolean
+    Private Overloads Function gf_SaveRecord(ByRef iRowIndex As Integer, ByRef dtblJournalMain As DataTable, ByRef dtblJournalDetail As DataTable, ByRef lExcelDataset As DataSet, ByRef sOrWorksheetName As String, ByRef tblErrorLog As DataTable, ByRef chkOverwrite As CheckBox, ByRef dtDate As DateTimePicker) As Boolean
         Try
             Dim sFin_JournalCode As String
             sFin_JournalCode = ""
@@ -337,7 +337,7 @@ Partial Public Class clsImportJournalTool
     ''' Inserts the header when sFinJournalCode is empty and updates it otherwise. Either way the
     ''' header's code comes back through sReturnJournalCode.
     ''' </summary>
-    Private Function gf_SaveRecord(ByRef sFinJournalCode As String, ByRef sEntityCode As String, ByRef sSubGroupCode As String, ByRef sJournalNo As String, ByRef dtDate As DateTimePicker, ByRef dtblJournalMain As DataTable, ByRef iRowIndex As Integer, ByRef sReturnJournalCode As String) As Boolean
+    Private Overloads Function gf_SaveRecord(ByRef sFinJournalCode As String, ByRef sEntityCode As String, ByRef sSubGroupCode As String, ByRef sJournalNo As String, ByRef dtDate As DateTimePicker, ByRef dtblJournalMain As DataTable, ByRef iRowIndex As Integer, ByRef sReturnJournalCode As String) As Boolean
         Try
             Dim pcGroupCode As SqlClient.SqlParameter
             Dim pcSubGroupCode As SqlClient.SqlParameter
@@ -466,7 +466,7 @@ Partial Public Class clsImportJournalTool
     ''' recompute, summary detail delete, optional reversal reminder, capital account. Every failure
     ''' path here rolls back the whole transaction.
     ''' </summary>
-    Private Function gf_SaveRecord(ByRef sReturnJournalCode As String, ByRef dtblJournalDetail As DataTable, ByRef sEntityCode As String, ByRef sSubGroupCode As String, ByRef dtDate As DateTimePicker, ByRef sValidateJournalNo As String, ByRef blnReversalReminder As Boolean, ByRef sPrevGroup As String, ByRef sPrevEntity As String, ByRef lExcelDataset As DataSet, ByRef sJournalNo As String, ByRef tblErrorLog As DataTable, ByRef sOrWorksheetName As String, ByRef sFinJournalCode As String) As Boolean
+    Private Overloads Function gf_SaveRecord(ByRef sReturnJournalCode As String, ByRef dtblJournalDetail As DataTable, ByRef sEntityCode As String, ByRef sSubGroupCode As String, ByRef dtDate As DateTimePicker, ByRef sValidateJournalNo As String, ByRef blnReversalReminder As Boolean, ByRef sPrevGroup As String, ByRef sPrevEntity As String, ByRef lExcelDataset As DataSet, ByRef sJournalNo As String, ByRef tblErrorLog As DataTable, ByRef sOrWorksheetName As String, ByRef sFinJournalCode As String) As Boolean
         Try
             Dim pcJournalNo As New SqlClient.SqlParameter("@Fin_JournalCode", SqlDbType.Int)
             Dim sStoredProc As String

@@ -127,7 +127,7 @@ Partial Public Class clsImportJournalTool
     ''' and returns False; nothing here commits, so that is left to the caller. An empty sFinCode or
     ''' "0" does nothing and returns True.
     ''' </summary>
-    Public Function gf_DeleteRecord(ByRef sFinCode As String, _
+    Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, _
     ByRef sFinReverseCode As String, _
     ByRef dtNextDate As DateTimePicker, _
     ByRef dtblAutoReversalJournalDetail As DataTable, _
@@ -217,7 +217,7 @@ Partial Public Class clsImportJournalTool
     ''' industry, customer location and assets values come back as 0 through ISNULL. An unknown code
     ''' adds no rows and still returns True; only an exception returns False.
     ''' </summary>
-    Private Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef dtblJournalDetails As DataTable) As Boolean
+    Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef dtblJournalDetails As DataTable) As Boolean
         Try
             gf_RetrieveRecord = True
             Dim ds As New DataSet

@@ -305,7 +305,7 @@ Partial Public Class clsImportJournalTool
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                 ByRef rbtnExport As System.Windows.Forms.RadioButton, _
                                 ByRef txtLocation As DrateTix.FMerge_TextBox, _
                                 ByRef btnBrowse As System.Windows.Forms.Button) As Boolean

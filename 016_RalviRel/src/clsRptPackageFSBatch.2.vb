@@ -241,7 +241,7 @@ Partial Public Class clsRptPackageFSBatch
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef txtPrefix As DrateTix.FMerge_TextBox, ByRef txtSuffix As DrateTix.FMerge_TextBox, ByRef txtFileName As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef txtPrefix As DrateTix.FMerge_TextBox, ByRef txtSuffix As DrateTix.FMerge_TextBox, ByRef txtFileName As DrateTix.FMerge_TextBox) As Boolean
         Try
             ' Example: prefix "Q1" and suffix "Final" give "Q1 - Reporting Pack 1 - Final". An
             ' empty prefix or suffix is dropped together with its separator.

@@ -13,7 +13,7 @@ Partial Public Class clsRptPackageFSBatch
     ''' option check stops at the first selected report that fails. Returns False on any failure or
     ''' exception.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef RptForm As RalviRel.Rpt_Package_FS_Batch, Optional ByVal sType As String = "Save") As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef RptForm As RalviRel.Rpt_Package_FS_Batch, Optional ByVal sType As String = "Save") As Boolean
         Try
             gf_Validate = True
             ErrorProvider.Clear()
@@ -348,7 +348,7 @@ Partial Public Class clsRptPackageFSBatch
     ''' Requires at least one of group or entity. Clears the provider first, so any mark set before
     ''' the call is removed.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboGroup As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboGroup As DrateTix.FMerge_LookUp, _
                             ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
             gf_Validate = True

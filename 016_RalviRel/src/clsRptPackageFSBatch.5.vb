@@ -8,7 +8,7 @@ Partial Public Class clsRptPackageFSBatch
     ''' Replaces the stored batch named in the form with the current settings. Returns True only
     ''' after commit. Every failure path rolls back and returns False.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef RptForm As Rpt_Package_FS_Batch) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef RptForm As Rpt_Package_FS_Batch) As Boolean
 
         Dim lng_SaveBatchCount As Integer
         Dim sqlparGroupCode As SqlClient.SqlParameter

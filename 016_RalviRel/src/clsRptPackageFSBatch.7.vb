@@ -10,7 +10,7 @@ Partial Public Class clsRptPackageFSBatch
     ''' bBatchValidate comes back True only when the batch has rows and all nine result tables are
     ''' present.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef RptForm As Rpt_Package_FS_Batch,
+    Public Overloads Function gf_RetrieveRecord(ByRef RptForm As Rpt_Package_FS_Batch,
                                       Optional ByRef bBatchValidate As Boolean = False,
                                       Optional ByRef chkShowAll As CheckBox = Nothing,
                                       Optional ByRef bIsValidatedData As Boolean = False) As Boolean

@@ -38,7 +38,7 @@ Partial Public Class clsRptPackageFSBatch
     End Function
 
 #End Region
-    Public Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef cboBatch As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef cboBatch As FMerge_LookUp) As Boolean
         Try
 
             pgTransactionYearType = clsData.TransactionYearType
@@ -82,7 +82,7 @@ Partial Public Class clsRptPackageFSBatch
             gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
-    Public Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboFromPeriod As FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
         Try
             gf_retrieveLookUpPeriod(cboFromPeriod, "")
             lblFromPeriod.Text = pgTransactionYearType
@@ -155,7 +155,7 @@ Partial Public Class clsRptPackageFSBatch
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboOptionType As FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboPeriod As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboOptionType As FMerge_LookUp, ByRef lblPeriod As Label, ByRef cboPeriod As FMerge_LookUp) As Boolean
         Try
             If cboOptionType.Text.Trim = "" Then Exit Function
             Dim sValue As String
@@ -174,7 +174,7 @@ Partial Public Class clsRptPackageFSBatch
             gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
-    Public Function gf_IntializeForm(ByRef cboOptionType As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboOptionType As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, _
                                         ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
                                         ByRef cboCFReconDesc9 As FMerge_LookUp) As Boolean
         Try

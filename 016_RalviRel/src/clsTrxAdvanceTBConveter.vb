@@ -41,7 +41,7 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
     Public Overrides Function gf_Validate() As Boolean
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry, _
                                      ByRef cboPeriod As FMerge_LookUp, _
                                              ByRef lblFromPeriod As Label, _
                                      ByRef cboBatch As FMerge_LookUp, _
@@ -135,7 +135,7 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
 
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef txtImportLocation As FMerge_TextBox, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef txtImportLocation As FMerge_TextBox, _
                                                 ByRef cboBatch As FMerge_LookUp, ByRef txtExportLocation As FMerge_TextBox, _
                                                 ByRef txtStartRow As FMerge_NumberBox, ByRef txtAccCode As FMerge_TextBox, _
                                                 ByRef txtDesc As FMerge_TextBox, ByRef txtDr As FMerge_TextBox, _
@@ -264,7 +264,7 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
 
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As FMerge_TextBox) As Boolean
 
         Try
             gf_Validate = True
@@ -489,7 +489,7 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
 
     End Function
 
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, _
                                       ByRef txtImportLocation As FMerge_TextBox, _
                                           ByRef cboBatch As FMerge_LookUp, _
                                           ByRef chkAll As CheckBox, _

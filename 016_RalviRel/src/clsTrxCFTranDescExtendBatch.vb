@@ -35,7 +35,7 @@ Public Class clsTrxCFTranDescExtendBatch
     End Function
 
 #Region "FORM CONTROL"
-    Public Function gf_IntializeForm(ByRef cboBatch As FMerge_LookUp, ByRef cboTransactionDesc As FMerge_LookUp, ByRef cboHeader As FMerge_LookUp, ByRef dgvSubCategory As FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboBatch As FMerge_LookUp, ByRef cboTransactionDesc As FMerge_LookUp, ByRef cboHeader As FMerge_LookUp, ByRef dgvSubCategory As FMerge_DataGridViewEntry) As Boolean
         Try
             With cboBatch
                 .ConnectionString = strConnection 'set the connection string to access
@@ -78,7 +78,7 @@ Public Class clsTrxCFTranDescExtendBatch
     ''' <summary>
     ''' Rebuilds the sub category grid from scratch with a single read-only lookup column.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgvSubCategory As FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSubCategory As FMerge_DataGridViewEntry) As Boolean
         Try
             With dgvSubCategory
                 .Rows.Clear()
@@ -104,7 +104,7 @@ Public Class clsTrxCFTranDescExtendBatch
     ''' Runs after a description is chosen. It resets the header and grid, selects the description's
     ''' header, lists its sub categories and returns in dsCFTranDesc the rows the import validates.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboTransactionDesc As FMerge_LookUp, ByRef dsCFTranDesc As DataSet, ByRef cboHeader As FMerge_LookUp, ByRef dgvSubCategory As FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboTransactionDesc As FMerge_LookUp, ByRef dsCFTranDesc As DataSet, ByRef cboHeader As FMerge_LookUp, ByRef dgvSubCategory As FMerge_DataGridViewEntry) As Boolean
         Try
             Dim intRowCnt As Integer
             Dim dsData As DataSet
@@ -198,7 +198,7 @@ Public Class clsTrxCFTranDescExtendBatch
     ''' sType "Save" checks the batch name and "Process" checks the description and header. The
     ''' selection check runs for every sType. The first failure marks its control and returns False.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef cboTransactionDesc As FMerge_LookUp, ByRef cboHeader As FMerge_LookUp, Optional ByVal sType As String = "Save") As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef cboTransactionDesc As FMerge_LookUp, ByRef cboHeader As FMerge_LookUp, Optional ByVal sType As String = "Save") As Boolean
         Try
             Dim bError As Boolean = True
             Dim intSelectedCnt As Integer
@@ -260,7 +260,7 @@ Public Class clsTrxCFTranDescExtendBatch
     ''' the header is inserted, then one detail row per checked company. All of it runs in one
     ''' transaction, and any exception rolls everything back.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef strBatchName As String, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef strBatchName As String, ByRef sFormName As String) As Boolean
         Try
 
             Dim param0 As SqlParameter
@@ -396,7 +396,7 @@ Public Class clsTrxCFTranDescExtendBatch
     ''' Loads a batch by name. With bIsValidatedData it only reports whether the batch has rows and
     ''' leaves the grid and checkboxes as they are.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef chkAll As CheckBox, ByRef sFormName As String, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef chkAll As CheckBox, ByRef sFormName As String, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
 
         Try
             Dim dsData As DataSet

@@ -25,7 +25,7 @@ Public Class clsTrxCOAExtendBatch
     Public Overrides Function gf_Validate() As Boolean
     End Function
 
-    Function gf_IntializeForm(ByRef cboBatch As FMerge_LookUp, ByRef cboL4AccountCode As FMerge_LookUp, _
+    Overloads Function gf_IntializeForm(ByRef cboBatch As FMerge_LookUp, ByRef cboL4AccountCode As FMerge_LookUp, _
                               ByRef cboLevel2AccountCode As FMerge_LookUp, ByRef cboLevel3AccountCode As FMerge_LookUp, _
                               ByRef cboTypeOfAccount As FMerge_LookUp, ByRef cboSubCategory As FMerge_LookUp) As Boolean
         Try
@@ -93,7 +93,7 @@ Public Class clsTrxCOAExtendBatch
     ''' two, level three, account type and sub-category boxes from it. gf_ImportExtendCOA later
     ''' copies this dataset into each group.
     ''' </summary>
-    Function gf_IntializeForm(ByRef cboL4AccountCode As FMerge_LookUp, ByRef dsCOA As DataSet, ByRef cboLevel2AccountCode As FMerge_LookUp, _
+    Overloads Function gf_IntializeForm(ByRef cboL4AccountCode As FMerge_LookUp, ByRef dsCOA As DataSet, ByRef cboLevel2AccountCode As FMerge_LookUp, _
                               ByRef cboLevel3AccountCode As FMerge_LookUp, ByRef cboTypeOfAccount As FMerge_LookUp, ByRef cboSubCategory As FMerge_LookUp) As Boolean
         Try
             ' The boxes are cleared first. If the account has no complete hierarchy they stay
@@ -145,7 +145,7 @@ Public Class clsTrxCOAExtendBatch
     ''' checked. The ticked-row check runs in every mode. Only the first failing check is flagged,
     ''' and Exit Function leaves the result False.
     ''' </summary>
-    Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetail As FMerge_DataGridViewEntry, _
+    Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetail As FMerge_DataGridViewEntry, _
                          ByRef cboBatch As FMerge_LookUp, ByRef cboL4AccountCode As FMerge_LookUp, _
                          ByRef cboLevel2AccountCode As FMerge_LookUp, ByRef cboLevel3AccountCode As FMerge_LookUp, _
                          ByRef cboTypeOfAccount As FMerge_LookUp, ByRef cboSubCategory As FMerge_LookUp, _
@@ -224,7 +224,7 @@ Public Class clsTrxCOAExtendBatch
     ''' group is deleted, a main row is inserted, and then one detail row is inserted per ticked
     ''' grid row. Any exception rolls back the whole transaction in the Catch.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef strBatchName As String, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef strBatchName As String, ByRef sFormName As String) As Boolean
         Try
             Dim prmGroupCode As New System.Data.SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
             Dim prmXCOAExtend As New System.Data.SqlClient.SqlParameter("@BatchName", SqlDbType.NVarChar, 255)
@@ -351,7 +351,7 @@ Public Class clsTrxCOAExtendBatch
     ''' the rest and hides the unticked ones. In that path the return value stays at its default
     ''' False, and bBatchValidate is what reports that the batch was found.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef chkAll As CheckBox, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef chkAll As CheckBox, _
                                       ByRef sFormName As String, Optional ByRef bBatchValidate As Boolean = False, _
                                       Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
         Try

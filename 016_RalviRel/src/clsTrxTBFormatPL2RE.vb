@@ -56,7 +56,7 @@ Public Class clsTrxTBFormatPL2RE
     ''' Progress, Status and Select columns. It also points the batch lookup at saved defaults for
     ''' this group and form.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef sFormName As String) As Boolean
         Try
             '=================datagrid=======================================================================================================
             pgTransactionYearType = TransactionYearType
@@ -145,7 +145,7 @@ Public Class clsTrxTBFormatPL2RE
     ''' characters, matching the size of the save parameter. "Export" skips the import folder,
     ''' prefix and file-name checks.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, _
                                     ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef cboBatch As DrateTix.FMerge_LookUp, _
                                     ByRef txtExportLocation As DrateTix.FMerge_TextBox, ByRef txtPrefix As DrateTix.FMerge_TextBox, _
                                     ByRef btnBrowseExport As Button, ByRef btnBrowseImport As Button, ByRef sType As String) As Boolean
@@ -243,7 +243,7 @@ Public Class clsTrxTBFormatPL2RE
     ''' Checks that the given box holds an existing folder. It is used for both the import and the
     ''' export locations.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox) As Boolean
         Try
             gf_Validate = True
 
@@ -369,7 +369,7 @@ Public Class clsTrxTBFormatPL2RE
     ''' Loads a saved batch into the form. With bIsValidatedData set, it only reports whether the
     ''' batch has rows and changes nothing. Exceptions are swallowed and the function returns False.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As DrateTix.FMerge_TextBox, _
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef txtImportLocation As DrateTix.FMerge_TextBox, _
                                       ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef chkAll As CheckBox, _
                                       ByRef txtExportLocation As DrateTix.FMerge_TextBox, ByRef txtPrefix As DrateTix.FMerge_TextBox, _
                                       ByRef sformName As String, ByRef bBatchValidate As Boolean, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean

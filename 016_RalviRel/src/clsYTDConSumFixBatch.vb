@@ -17,7 +17,7 @@ Public Class clsYTDConSumFixBatch
 
     ''' <summary>this method is used to Initialize the data grid view layout.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry) As Boolean
         Dim objDCol As DataGridViewButtonColumn
         Try
             objDCol = New DataGridViewButtonColumn()
@@ -151,7 +151,7 @@ Public Class clsYTDConSumFixBatch
     ''' </summary>
     ''' <param name="dgDetailEntry">datagridview object</param>
     ''' <param name="btnFixAll">btn FixAll object</param>
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry, ByRef btnFixAll As Button) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As FMerge_DataGridViewEntry, ByRef btnFixAll As Button) As Boolean
         Dim sProcName As String
         Dim objParameter As SqlClient.SqlParameter
         Dim ds As DataSet
@@ -222,7 +222,7 @@ Public Class clsYTDConSumFixBatch
     End Function
     ''' <summary>this method will be used to update the fix of data grid view data.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgDetailEntry As FMerge_DataGridViewEntry, ByRef iRowIndex As Integer) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgDetailEntry As FMerge_DataGridViewEntry, ByRef iRowIndex As Integer) As Boolean
         Dim sProcName As String
         Dim objGrpParam, objSubGroupParam, objEntityParam, objFinParam, objCOAParam As SqlClient.SqlParameter
         Dim sSubGroup, sEntity, sFinancialYear, sNew As String

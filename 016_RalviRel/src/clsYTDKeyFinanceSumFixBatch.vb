@@ -40,7 +40,7 @@ Public Class clsYTDKeyFinanceSumFixBatch
     ''' Builds the sixteen grid columns. Both the loader and gf_SaveRecord look cells up by these
     ''' column names, so renaming a column breaks them.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry) As Boolean
 
         Try
             'Add a reference button (Fix) in the Entry Table
@@ -166,7 +166,7 @@ Public Class clsYTDKeyFinanceSumFixBatch
     ''' Reloads the grid from the fix-tool procedure for the current group and enables Fix All only
     ''' when at least one row comes back.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, ByRef btnFixAll As Button) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, ByRef btnFixAll As Button) As Boolean
 
         Dim i As Integer
         Dim DSDetail As DataSet 'DataSet for Entity Detail
@@ -243,7 +243,7 @@ Public Class clsYTDKeyFinanceSumFixBatch
     ''' Re-saves the summary row behind grid row iRowIndex. iRowIndex must refer to an existing row;
     ''' the code only checks that the grid has rows.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, ByRef iRowIndex As Integer) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, ByRef iRowIndex As Integer) As Boolean
         Dim DSDetail As DataSet
         Dim EntityCode, ReportingCode, FiscalYearCode, COACode As String
         Dim Fin_BI_KeyFinance_Summary_Code As String

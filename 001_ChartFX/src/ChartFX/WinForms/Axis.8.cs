@@ -34,7 +34,8 @@ namespace ChartFX.WinForms {
       Measure,
       Layout,
       Paint,
-      Finish
+      Finish,
+      Normal, TwoLevels, Rotate45, Rotate90
     }
 
     #endregion internal

@@ -3,7 +3,7 @@ using System.Globalization;
 
 namespace ChartFX.WinForms
 {
-	internal class DateAxisScale : AxisScaleBase, IScaleCalculator
+	internal partial class DateAxisScale : AxisScaleBase, IScaleCalculator
 	{
 		private bool alignToMonthEnd;
 		private bool monthly;

@@ -2,7 +2,7 @@ using System;
 
 namespace ChartFX.WinForms
 {
-	internal class TickScale : AxisScaleBase, IScaleCalculator
+	internal partial class TickScale : AxisScaleBase, IScaleCalculator
 	{
 		public TickScale(Axis axis, IDataArray dataArray, int dataCount) : base(axis, dataArray, dataCount)
 		{

@@ -629,9 +629,18 @@ namespace ChartFX.WinForms
     public partial interface IDataArray
     {
         double this[int series, int point] { get; set; }
+        double this[int point] { get; set; }
+        bool HasData { get; }
     }
     public partial interface IScaleCalculator
     {
+        bool HasValues();
+        void AdjustStep(double range, ref double step, ref double minorStep);
+        double a(double value, double offset, double step, ref bool isLabel);
+        double a(double value, double offset, out bool fromData, out bool showLabel, ref double previous);
+        double GetStep(double value, double offset, double step, ref bool isLabel);
+        double GetStep(double value, double offset, out bool fromData, out bool showLabel, ref double previous);
+        string FormatValue(double value, ValueFormat format);
     }
     public enum Gallery
     {
@@ -656,5 +665,12 @@ namespace ChartFX.WinForms
         Contour = 18,
         CurveArea = 19,
         Gantt = 20,
+    }
+    public enum FillMode
+    {
+        Solid = 0,
+        Monochrome = 1,
+        Pattern = 2,
+        Gradient = 3,
     }
 }

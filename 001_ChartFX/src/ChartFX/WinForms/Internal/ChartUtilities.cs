@@ -2,7 +2,7 @@ using System;
 using System.Drawing;
 using System.Globalization;
 
-namespace ChartFX.WinForms.Internal
+namespace ChartFX.WinForms
 {
 	/// <summary>Small conversions the chart's classes share.</summary>
 	internal static partial class ChartUtilities
