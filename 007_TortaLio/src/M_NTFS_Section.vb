@@ -1,7 +1,7 @@
 Imports DralaNorBusiness.clsData
 Imports DralaNorBusiness.clsMNotesSection
 Imports System.Math
-Imports DrateTix.FMerge_TextBox
+Imports DrateTix
 
 ''' <summary>
 ''' Maintenance screen for notes sections. sFinNotesSectionCode holds the code of the loaded record

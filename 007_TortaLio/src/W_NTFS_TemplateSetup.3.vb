@@ -173,7 +173,7 @@ Partial Public Class W_NTFS_TemplateSetup
         End Try
     End Sub
 
-    Private Sub chkCategoryTypeSelectAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkCategoryTypeSelectAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkCategoryTypeSelectAll.CheckedChanged
         
         Dim i, j As Integer
         Dim objRow() As DataRow
@@ -201,7 +201,7 @@ Partial Public Class W_NTFS_TemplateSetup
         End With
     End Sub
     
-    Private Sub chkSubCatTypeSelectAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkSubCatTypeSelectAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSubCatTypeSelectAll.CheckedChanged
         
         Dim objRow() As DataRow
         Dim objRowNew As DataRow
@@ -247,7 +247,7 @@ Partial Public Class W_NTFS_TemplateSetup
         End With
     End Sub
   
-    Private Sub chkSectionSelectAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkSectionSelectAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSectionSelectAll.CheckedChanged
         
         Dim i, j As Integer
         Dim objRow() As DataRow
@@ -276,7 +276,7 @@ Partial Public Class W_NTFS_TemplateSetup
         End With
     End Sub
   
-    Private Sub chkSunTranxSelectAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkSunTranxSelectAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSunTranxSelectAll.CheckedChanged
         
         Dim objRow() As DataRow
         Dim objRowNew As DataRow

@@ -128,7 +128,7 @@ Public Class clsNotesJournalErrorTrack
             sREPLACE_TEXT = ""
             ' Any form name other than this one runs the omission report. The title, RDLC file and
             ' stored procedure name must change together.
-            If sFormName = "Rpt_NotesJournal_ErrorTrack" Then
+            If sFormName = "Rpt_NotesJournal_ErrorTrackV2" Then
                 sReportTitle = "Notes to Financial Statement Journal Entry Error Tracking Report"
                 sDATASET_NAME = "Rpt_Notes_JournalErrorTrack.rdlc"
                 sREPLACE_TEXT = "Finproc_Rpt_NotesJournalErrorTrack"

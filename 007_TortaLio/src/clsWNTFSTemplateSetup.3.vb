@@ -113,7 +113,7 @@ Partial Public Class clsWNTFSTemplateSetup
                     End Select
                 Next
 
-                .ScrollBars = ScrollBars.Both
+                .ScrollBars = System.Windows.Forms.ScrollBars.Both
                 .RowHeadersVisible = False
 
             End With
@@ -165,7 +165,7 @@ Partial Public Class clsWNTFSTemplateSetup
                 .Rows(0).Cells("No").Style.WrapMode = DataGridViewTriState.True
                 .Rows(0).Cells("No").Value = 1
 
-                .ScrollBars = ScrollBars.Both
+                .ScrollBars = System.Windows.Forms.ScrollBars.Both
                 .RowHeadersVisible = False
                 .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
             End With

@@ -46,7 +46,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
 
             sqlparam_Group.Value = clsData.GroupId
             sqlparam_EntityCode.Value = sEntity
-            sqlparam_FinPeriodCode.Value = cboPeriod.Text(FMerge_LookUp.Column.Fin_Period_Code)
+            sqlparam_FinPeriodCode.Value = cboPeriod.Text("Fin_Period_Code")
             ' Fixed at 2 for every call from this method.
             sqlparam_previousoption.Value = 2
             sqlparam_Fin_Pre_Period.Value = pclsW_BatchNotesToAccount.gf_RetrievePrevPeriod(cboPeriod)
@@ -62,12 +62,12 @@ Partial Public Class clsW_BatchNTFS_Tranx
                 ' template code is sent.
                 If chkTemplatePlan.Checked = True Then
                     sqlparam_AllTemplate.Value = False
-                    sqlparam_TemplatePlan.Value = cboTemplate.Text(FMerge_LookUp.Column.Fin_Notes_TemplatePlan_Code)
+                    sqlparam_TemplatePlan.Value = cboTemplate.Text("Fin_Notes_TemplatePlan_Code")
                     sqlparam_Template.Value = 0
                 Else
                     sqlparam_AllTemplate.Value = False
                     sqlparam_TemplatePlan.Value = 0
-                    sqlparam_Template.Value = cboTemplate.Text(FMerge_LookUp.Column.Fin_Notes_Code)
+                    sqlparam_Template.Value = cboTemplate.Text("Fin_Notes_Code")
                 End If
             End If
             ' Replaces the caller's data set through ByRef; on an exception it keeps its previous

@@ -12,7 +12,7 @@ Partial Public Class W_CustomReport_Segmentation
             txtReportCode.Tag = ""
             txtReportName.Text = ""
             'Load from and to Maxlength
-            pclsWCustomReportSegment.gf_SetMaxlength(Me)
+            pclsWCustomReportSegment.gf_SetMaxlength(Me, "Trx_Custom_Report_Main", Nothing)
             pclsWCustomReportSegment.gf_IntializeForm(dgListReport, dgFormula)
 
             'Refresh data in the report control 

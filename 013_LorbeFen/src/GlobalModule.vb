@@ -27,3 +27,12 @@ Module GlobalModule
         End Try
     End Sub
 End Module
+
+''' <summary>
+''' The @iReportType codes of the budget reports: 0 month, 1 quarter, 2 year.
+''' </summary>
+Public Enum enmBudgetReportType
+    YRTOP = 0
+    YRTOQ = 1
+    YTD = 2
+End Enum

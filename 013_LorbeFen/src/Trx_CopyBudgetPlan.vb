@@ -168,13 +168,13 @@ Public Class Trx_CopyBudgetPlan
                     ProgressBarCOA.Value = 0
                     Exit Sub
                 End If
-                If pclsWBudgetProcessTB.gf_ImportTrialBalance(lExcelDataset, Nothing, cboGroup, cboEntity, cboPlan, cboCPeriod, ProgressBarCOA, "CopyType", "CopyType", intPeriodCode, True) = False Then
+                If pclsWBudgetProcessTB.gf_ImportTrialBalance(lExcelDataset, Nothing, cboEntity, cboPlan, cboCPeriod, "", False, "CopyType", "CopyType", intPeriodCode, True) = False Then
                     clsConnection.gf_RollbackTrans()
                     pclsError.gf_ErrorHandler("NoBudgetTB", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                     ProgressBarCOA.Value = 0
                     Exit Sub
                 End If
-                If pclsWBudgetProcessTB.gf_InsertTrialBalance(cboGroup, cboEntity, cboPlan, cboCPeriod, txtPLCurRate, txtCurRate, Nothing, Nothing, Nothing, Nothing, "ImportMultiple", intPeriodCode, True) = False Then
+                If pclsWBudgetProcessTB.gf_InsertTrialBalance(cboEntity, cboPlan, cboCPeriod, txtPLCurRate, txtCurRate, Nothing, Nothing, Nothing, Nothing, "ImportMultiple", intPeriodCode, True) = False Then
                     clsConnection.gf_RollbackTrans()
                     pclsError.gf_ErrorHandler("NoBudgetTB", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                     ProgressBarCOA.Value = 0
@@ -223,14 +223,14 @@ Public Class Trx_CopyBudgetPlan
                 End If
                 ' The single-period import passes 0 as the period code, while the multi-period
                 ' branch passes intPeriodCode.
-                If pclsWBudgetProcessTB.gf_ImportTrialBalance(lExcelDataset, Nothing, cboGroup, cboEntity, cboPlan, cboCPeriod, ProgressBarCOA, "CopyType", "", 0, True) = False Then
+                If pclsWBudgetProcessTB.gf_ImportTrialBalance(lExcelDataset, Nothing, cboEntity, cboPlan, cboCPeriod, "", False, "CopyType", "", 0, True) = False Then
                     clsConnection.gf_RollbackTrans()
                     pclsError.gf_ErrorHandler("NoBudgetTB", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                     ProgressBarCOA.Value = 0
                     Exit Sub
                 End If
 
-                If pclsWBudgetProcessTB.gf_InsertTrialBalance(cboGroup, cboEntity, cboPlan, cboCPeriod, txtPLCurRate, txtCurRate, Nothing, Nothing, Nothing, Nothing, Nothing, intPeriodCode, True) = False Then
+                If pclsWBudgetProcessTB.gf_InsertTrialBalance(cboEntity, cboPlan, cboCPeriod, txtPLCurRate, txtCurRate, Nothing, Nothing, Nothing, Nothing, Nothing, intPeriodCode, True) = False Then
                     clsConnection.gf_RollbackTrans()
                     pclsError.gf_ErrorHandler("NoBudgetTB", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                     ProgressBarCOA.Value = 0

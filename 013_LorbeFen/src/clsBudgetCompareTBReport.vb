@@ -19,7 +19,7 @@ Public Class clsBudgetCompareTBReport
     ''' Binds the reporting group lookup to the current group, then binds both plan lookups through
     ''' the one-argument overload.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPlanFrom As DrateTix.FMerge_LookUp, ByRef cboPlanTo As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPlanFrom As DrateTix.FMerge_LookUp, ByRef cboPlanTo As DrateTix.FMerge_LookUp) As Boolean
         Try
             With cboGroup
                 .ConnectionString = strConnection
@@ -39,7 +39,7 @@ Public Class clsBudgetCompareTBReport
     ''' Binds a plan lookup to the distinct budget plans of group intGroupId. The selected text
     ''' comes from Description.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboPlanObj As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPlanObj As DrateTix.FMerge_LookUp) As Boolean
         Try
             With cboPlanObj
                 .ConnectionString = strConnection

@@ -22,7 +22,7 @@ Public Class clsBudgetReport
     ''' and audit columns, appends a Select checkbox column, and sets up the reporting-group lookup
     ''' that the report methods read. Errors go to gf_ErrorHandler.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgObject As DrateTix.FMerge_DataGridViewEntry, ByRef cboGroup As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgObject As DrateTix.FMerge_DataGridViewEntry, ByRef cboGroup As DrateTix.FMerge_LookUp) As Boolean
         Dim dsReports As DataSet
         Dim pReportParamGroupID As SqlParameter
         Dim pReportParamRptType As SqlParameter

@@ -78,7 +78,7 @@ Public Class clsCOA_LevelThree
     Public Overloads Overrides Function gf_DeleteRecord() As Boolean
 
     End Function
-    Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, ByRef sStatus As String, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, Optional ByRef sStatus As String = "", Optional ByRef sFormName As String = "") As Boolean
         Dim sqlparamFinCode As SqlParameter
         Dim sqlparamGroupCode As SqlParameter
         Dim sqlparamResult As SqlParameter

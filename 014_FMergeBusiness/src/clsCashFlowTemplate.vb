@@ -2196,7 +2196,7 @@ Public Class clsCashFlowTemplate
     ''' <summary>
     ''' blnIsSave picks the save right; otherwise the delete right is checked. Errors return False.
     ''' </summary>
-    Public Function gf_ValidateUserSecurities(ByRef sCode As String, ByRef blnIsSave As Boolean) As Boolean
+    Public Function gf_ValidateUserSecurities(ByRef sCode As String, Optional ByRef blnIsSave As Boolean = True) As Boolean
         Try
             gf_ValidateUserSecurities = True
 

@@ -69,7 +69,7 @@ Public Class clsCurrencyMonthly
     ''' </summary>
     Public Overloads Function gf_IntializeForm(ByRef dgvCurrency As DrateTix.FMerge_DataGridViewEntry, _
                                                ByRef cboPeriod As DrateTix.FMerge_LookUp, _
-                                               ByRef sSelectType As String) As Boolean
+                                               Optional ByRef sSelectType As String = "default") As Boolean
         Try
             Dim dsCurrency As DataSet
             Dim sSQLString As String

@@ -280,7 +280,7 @@ Public MustInherit Class clsData
 
 #Region "Function"
 
-    Public Sub gf_SetMaxlength(ByVal inForm As Form, ByVal inTable As String, Optional ByVal inSql As String = Nothing)
+    Public Sub gf_SetMaxlength(ByVal inForm As Form, Optional ByVal inTable As String = "", Optional ByVal inSql As String = Nothing)
         Dim sql As String
         Dim dTemp As DataSet
         Dim ctrl As Control
@@ -485,7 +485,7 @@ Public MustInherit Class clsData
     ''' </summary>
     ''' <param name="inForm"></param>
     ''' <remarks></remarks>
-    Public Sub gf_ClearForm(ByRef inForm As Form)
+    Public Function gf_ClearForm(ByRef inForm As Form) As Boolean
         Dim ctrl As Control
         Dim lkpCtrl As DrateTix.FMerge_LookUp
         Dim chk As Object
@@ -514,7 +514,8 @@ Public MustInherit Class clsData
             End Select
 
         Next
-    End Sub
+        gf_ClearForm = True
+    End Function
 
     ''' <summary>
     ''' All controls reset

@@ -1104,7 +1104,7 @@ Public Class clsExtended
     ''' <param name="txtCurDesc">Textbox : Description</param>
     ''' <returns>Boolean</returns>
     ''' ************************************************************************************************
-    Public Shared Function gf_RetrieveCurrency(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef txtCurRate As DrateTix.FMerge_NumberBox, ByRef txtCurCode As DrateTix.FMerge_TextBox, ByRef txtCurDesc As DrateTix.FMerge_TextBox, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sType As String) As Boolean
+    Public Shared Function gf_RetrieveCurrency(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef txtCurRate As DrateTix.FMerge_NumberBox, ByRef txtCurCode As DrateTix.FMerge_TextBox, ByRef txtCurDesc As DrateTix.FMerge_TextBox, ByRef cboPeriod As DrateTix.FMerge_LookUp, Optional ByRef sType As String = "") As Boolean
         Dim pDataSet As DataSet
         Dim sSQL As String
         Try
@@ -2016,21 +2016,21 @@ Public Class clsExtended
     ''' <returns>Boolean</returns>
     ''' ************************************************************************************************
     Public Shared Function gf_AuditTrialInsert(ByRef sFormName As String,
-                                            ByRef sFormCriteria1 As String,
-                                            ByRef sFormCriteria2 As String,
-                                            ByRef sFormCriteria3 As String,
-                                            ByRef sTrxCode As String,
-                                            ByRef sTrxName As String,
-                                            ByRef sJournalNo As String,
-                                            ByRef sSubGroupName As String,
-                                            ByRef sEntityName As String,
-                                            sMainCategory As String,
-                                            ByRef sSubCategory As String,
-                                            ByRef sFinancialYear As String,
-                                            ByRef sFinancialPeriod As String,
-                                            ByRef sRemarks As String,
-                                            ByRef sFormAction As String,
-                                            ByRef blnIsSQLTrans As Boolean,
+                                            Optional ByRef sFormCriteria1 As String = "",
+                                            Optional ByRef sFormCriteria2 As String = "",
+                                            Optional ByRef sFormCriteria3 As String = "",
+                                            Optional ByRef sTrxCode As String = "",
+                                            Optional ByRef sTrxName As String = "",
+                                            Optional ByRef sJournalNo As String = "",
+                                            Optional ByRef sSubGroupName As String = "",
+                                            Optional ByRef sEntityName As String = "",
+                                            Optional sMainCategory As String = "",
+                                            Optional ByRef sSubCategory As String = "",
+                                            Optional ByRef sFinancialYear As String = "",
+                                            Optional ByRef sFinancialPeriod As String = "",
+                                            Optional ByRef sRemarks As String = "",
+                                            Optional ByRef sFormAction As String = "",
+                                            Optional ByRef blnIsSQLTrans As Boolean = False,
                                             Optional ByRef sFormCriteria4 As String = "") As Boolean
         Dim prmGroupCode, prmUserName, prmFormName, prmFormCriteria1, prmFormCriteria2, prmFormCriteria3, prmTrxCode, prmTrxName,
             prmJournalNo, prmSubGroup, prmEntityName, prmMainCategory, prmSubCategory, prmFinancialYear, prmFinancialPeriod,

@@ -522,6 +522,29 @@ Partial Public Class clsJournalEntry
             gf_AdvanceRetrieveRecord = 0
         End Try
     End Function
+
+    ''' <summary>
+    ''' Returns the group's unclassified (blnUnclassified True) or unallocated default code for a
+    ''' segment column of the journal grid: 4 gives the industry, 5 and 6 the country. Returns 0
+    ''' when none is configured or an error occurs.
+    ''' </summary>
+    Public Overloads Function gf_RetrieveRecord(ByRef intColumns As Integer, ByRef blnUnclassified As Boolean) As Integer
+        Try
+            Dim sKind As String = IIf(blnUnclassified, "Unclassified", "Unallocated")
+            Dim sSQL As String
+            If intColumns = 4 Then
+                sSQL = "SELECT Fin_IndustriesCode FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Industries WITH (NOLOCK) ON " & _
+                       "M_GroupProfile_Extra." & sKind & "Industry = M_Industries.Fin_IndustriesCode WHERE M_GroupProfile_Extra.GroupCode = @GroupCode"
+            Else
+                sSQL = "SELECT Fin_CountryCode FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Country WITH (NOLOCK) ON " & _
+                       "M_GroupProfile_Extra." & sKind & "Country = M_Country.Fin_CountryCode WHERE M_GroupProfile_Extra.GroupCode = @GroupCode"
+            End If
+            Dim ds As DataSet = gf_ExecuteStoredProcedureDataSet(CommandType.Text, sSQL, New SqlClient.SqlParameter("@GroupCode", gCompanyCode))
+            If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then Return CInt(ds.Tables(0).Rows(0).Item(0))
+        Catch ex As Exception
+        End Try
+        Return 0
+    End Function
 #End Region
 
 End Class

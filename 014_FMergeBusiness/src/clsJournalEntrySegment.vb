@@ -255,7 +255,7 @@ Public Class clsJournalEntrySegment
 
     End Sub
 
-    Public Overloads Function gf_RetrieveRecord(ByRef sFinJournalCode As String, ByRef sSegment As String, ByRef blnIsLookUp As Boolean, ByRef sFinCOACode As String, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinJournalCode As String, ByRef sSegment As String, Optional ByRef blnIsLookUp As Boolean = True, Optional ByRef sFinCOACode As String = "", _
                                       Optional ByRef blnIsTag As Boolean = False) As String
         Dim dsTemp As DataSet
         Dim sSQL As String

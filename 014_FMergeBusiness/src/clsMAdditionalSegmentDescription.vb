@@ -568,7 +568,7 @@ Public Class clsMAdditionalSegmentDescription
     ''' <param name="blnIsSave"></param>
     ''' <returns>True - If validation successful</returns>
     ''' <remarks></remarks>
-    Public Function gf_ValidateUserSecurities(ByRef blnIsSave As Boolean) As Boolean
+    Public Function gf_ValidateUserSecurities(Optional ByRef blnIsSave As Boolean = False) As Boolean
         Try
             gf_ValidateUserSecurities = True
 

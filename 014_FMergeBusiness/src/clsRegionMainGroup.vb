@@ -460,7 +460,7 @@ Public Class clsRegionMainGroup
     ''' Checks the save right when blnIsSave is True, otherwise the delete right, both under the
     ''' "SegmentSetup" form key. Any exception denies access.
     ''' </summary>
-    Public Function gf_ValidateUserSecurities(ByRef blnIsSave As Boolean) As Boolean
+    Public Function gf_ValidateUserSecurities(Optional ByRef blnIsSave As Boolean = False) As Boolean
         Try
             gf_ValidateUserSecurities = True
             If blnIsSave = True Then

@@ -546,6 +546,171 @@ Partial Public Class clsRptFormSetting
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Nine rows for the key financial data balance sheet report: the four period options, the
+    ''' reporting group, entity and level, the two checkboxes; then the ticked report lines.
+    ''' </summary>
+    Public Shared Sub gs_Save_Rpt_KeyFinancialData_BS(ByRef sFormName As String, ByRef rdYearToDate As System.Windows.Forms.RadioButton, _
+                                                      ByRef rdAnalysisYearly As System.Windows.Forms.RadioButton, ByRef rdAnalysisQuarterly As System.Windows.Forms.RadioButton, _
+                                                      ByRef rdAnalysisComparison As System.Windows.Forms.RadioButton, ByRef cboGroup As DrateTix.FMerge_LookUp, _
+                                                      ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboLevel As DrateTix.FMerge_LookUp, _
+                                                      ByRef chkRemoveZero As System.Windows.Forms.CheckBox, ByRef chkShowDetail As System.Windows.Forms.CheckBox, _
+                                                      ByRef dgReportList As DrateTix.FMerge_DataGridViewEntry)
+        Try
+            Dim tb As DataTable = gf_retrieveDataSetTable(True)
+            Dim tbDetail As DataTable = gf_retrieveDataSetTable(False)
+            Dim iRowCnt As Integer
+            gs_DeleteExistingData(tb, sFormName)
+            gs_DeleteExistingData(tbDetail, sFormName)
+
+            With tb
+                For icount As Integer = 1 To 9
+                    .Rows.Add()
+                    iRowCnt = .Rows.Count - 1
+                    .Rows(iRowCnt).Item("IsNetwork") = clsData.bIsNetwork
+                    .Rows(iRowCnt).Item("GroupCode") = gCompanyCode
+                    .Rows(iRowCnt).Item("FormName") = sFormName
+                    Select Case icount
+                        Case 1
+                            gs_AsignCheckBoxRadioButtonData(rdYearToDate, tb, iRowCnt)
+                        Case 2
+                            gs_AsignCheckBoxRadioButtonData(rdAnalysisYearly, tb, iRowCnt)
+                        Case 3
+                            gs_AsignCheckBoxRadioButtonData(rdAnalysisQuarterly, tb, iRowCnt)
+                        Case 4
+                            gs_AsignCheckBoxRadioButtonData(rdAnalysisComparison, tb, iRowCnt)
+                        Case 5
+                            gs_AsignFMerge_LookUpData(cboGroup, tb, iRowCnt, "Fin_BI_ReportingCode")
+                        Case 6
+                            gs_AsignFMerge_LookUpData(cboEntity, tb, iRowCnt, "Fin_Entity_Main_Code")
+                        Case 7
+                            gs_AsignFMerge_LookUpData(cboLevel, tb, iRowCnt, "ParameterID")
+                        Case 8
+                            gs_AsignCheckBoxRadioButtonData(chkRemoveZero, tb, iRowCnt)
+                        Case 9
+                            gs_AsignCheckBoxRadioButtonData(chkShowDetail, tb, iRowCnt)
+                    End Select
+                Next
+            End With
+            gf_SaveDataTableDetail(dgReportList, "Select", tbDetail, sFormName, "Fin_BI_KeyFinancial_Item_Code")
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fourteen rows for the key financial data income statement report: the eight period and
+    ''' analysis options, the reporting group, entity and level, the two checkboxes; then the ticked
+    ''' report lines.
+    ''' </summary>
+    Public Shared Sub gs_Save_Rpt_KeyFinancialData_IS(ByRef sFormName As String, ByRef rdYearToPeriod As System.Windows.Forms.RadioButton, _
+                                                      ByRef rdYearToQuarter As System.Windows.Forms.RadioButton, ByRef rdYearToDate As System.Windows.Forms.RadioButton, _
+                                                      ByRef rdAnalysisYearly As System.Windows.Forms.RadioButton, ByRef rdAnalysisQuarterly As System.Windows.Forms.RadioButton, _
+                                                      ByRef rdAnalysisComparison As System.Windows.Forms.RadioButton, ByRef rdAnalysisComparisonYTD As System.Windows.Forms.RadioButton, _
+                                                      ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, _
+                                                      ByRef cboLevel As DrateTix.FMerge_LookUp, ByRef chkRemoveZero As System.Windows.Forms.CheckBox, _
+                                                      ByRef chkShowDetail As System.Windows.Forms.CheckBox, ByRef dgReportList As DrateTix.FMerge_DataGridViewEntry, _
+                                                      ByRef rdMultipleQuarter As System.Windows.Forms.RadioButton)
+        Try
+            Dim tb As DataTable = gf_retrieveDataSetTable(True)
+            Dim tbDetail As DataTable = gf_retrieveDataSetTable(False)
+            Dim iRowCnt As Integer
+            gs_DeleteExistingData(tb, sFormName)
+            gs_DeleteExistingData(tbDetail, sFormName)
+
+            With tb
+                For icount As Integer = 1 To 13
+                    .Rows.Add()
+                    iRowCnt = .Rows.Count - 1
+                    .Rows(iRowCnt).Item("IsNetwork") = clsData.bIsNetwork
+                    .Rows(iRowCnt).Item("GroupCode") = gCompanyCode
+                    .Rows(iRowCnt).Item("FormName") = sFormName
+                    Select Case icount
+                        Case 1
+                            gs_AsignCheckBoxRadioButtonData(rdYearToPeriod, tb, iRowCnt)
+                        Case 2
+                            gs_AsignCheckBoxRadioButtonData(rdYearToQuarter, tb, iRowCnt)
+                        Case 3
+                            gs_AsignCheckBoxRadioButtonData(rdYearToDate, tb, iRowCnt)
+                        Case 4
+                            gs_AsignCheckBoxRadioButtonData(rdAnalysisYearly, tb, iRowCnt)
+                        Case 5
+                            gs_AsignCheckBoxRadioButtonData(rdAnalysisQuarterly, tb, iRowCnt)
+                        Case 6
+                            gs_AsignCheckBoxRadioButtonData(rdAnalysisComparison, tb, iRowCnt)
+                        Case 7
+                            gs_AsignCheckBoxRadioButtonData(rdMultipleQuarter, tb, iRowCnt)
+                        Case 8
+                            gs_AsignCheckBoxRadioButtonData(rdAnalysisComparisonYTD, tb, iRowCnt)
+                        Case 9
+                            gs_AsignFMerge_LookUpData(cboGroup, tb, iRowCnt, "Fin_BI_ReportingCode")
+                        Case 10
+                            gs_AsignFMerge_LookUpData(cboEntity, tb, iRowCnt, "Fin_Entity_Main_Code")
+                        Case 11
+                            gs_AsignFMerge_LookUpData(cboLevel, tb, iRowCnt, "ParameterID")
+                        Case 12
+                            gs_AsignCheckBoxRadioButtonData(chkRemoveZero, tb, iRowCnt)
+                        Case 13
+                            gs_AsignCheckBoxRadioButtonData(chkShowDetail, tb, iRowCnt)
+                    End Select
+                Next
+            End With
+            gf_SaveDataTableDetail(dgReportList, "Select", tbDetail, sFormName, "Fin_BI_KeyFinancial_Item_Code")
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Four rows: the reporting group, the select-all checkbox and the key financial data item,
+    ''' written as for the omitted error track report, then the entity. The period is not saved.
+    ''' </summary>
+    Public Shared Sub gs_Save_Rpt_KeyFinancialData_ErrorTrackReconciliation(ByRef sFormName As String, ByRef cboGroup As DrateTix.FMerge_LookUp, _
+                                                                            ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef chkSelectAll As System.Windows.Forms.CheckBox, _
+                                                                            ByRef cboKeyFinancialDataSetup As DrateTix.FMerge_LookUp)
+        gs_Save_Rpt_KeyFinancialData_RptGrp_OmittedErrorTrack(sFormName, cboGroup, chkSelectAll, cboKeyFinancialDataSetup)
+        Try
+            Dim tb As DataTable = gf_retrieveDataSetTable(True)
+            tb.Rows.Add()
+            Dim iRowCnt As Integer = tb.Rows.Count - 1
+            tb.Rows(iRowCnt).Item("IsNetwork") = clsData.bIsNetwork
+            tb.Rows(iRowCnt).Item("GroupCode") = gCompanyCode
+            tb.Rows(iRowCnt).Item("FormName") = sFormName
+            gs_AsignFMerge_LookUpData(cboEntity, tb, iRowCnt, "Fin_Entity_Main_Code")
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Three rows: the reporting group, the select-all checkbox and the key financial data item.
+    ''' The period is not saved.
+    ''' </summary>
+    Public Shared Sub gs_Save_Rpt_KeyFinancialData_RptGrp_OmittedErrorTrack(ByRef sFormName As String, ByRef cboGroup As DrateTix.FMerge_LookUp, _
+                                                                            ByRef chkSelectAll As System.Windows.Forms.CheckBox, ByRef cboKeyFinancialDataSetup As DrateTix.FMerge_LookUp)
+        Try
+            Dim tb As DataTable = gf_retrieveDataSetTable(True)
+            Dim iRowCnt As Integer
+            gs_DeleteExistingData(tb, sFormName)
+
+            With tb
+                For icount As Integer = 1 To 3
+                    .Rows.Add()
+                    iRowCnt = .Rows.Count - 1
+                    .Rows(iRowCnt).Item("IsNetwork") = clsData.bIsNetwork
+                    .Rows(iRowCnt).Item("GroupCode") = gCompanyCode
+                    .Rows(iRowCnt).Item("FormName") = sFormName
+                    Select Case icount
+                        Case 1
+                            gs_AsignFMerge_LookUpData(cboGroup, tb, iRowCnt, "Fin_BI_ReportingCode")
+                        Case 2
+                            gs_AsignCheckBoxRadioButtonData(chkSelectAll, tb, iRowCnt)
+                        Case 3
+                            gs_AsignFMerge_LookUpData(cboKeyFinancialDataSetup, tb, iRowCnt, "Fin_BI_KeyFinancial_Item_Code")
+                    End Select
+                Next
+            End With
+        Catch ex As Exception
+        End Try
+    End Sub
+
  
 #End Region
 

@@ -193,7 +193,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
     ''' blnIsSave True checks save permission for "GoodwillGrp", and False checks delete permission.
     ''' Any error is logged and returns False, so the action is refused.
     ''' </summary>
-    Public Function gf_ValidateUserSecurities(ByRef blnIsSave As Boolean) As Boolean
+    Public Function gf_ValidateUserSecurities(Optional ByRef blnIsSave As Boolean = True) As Boolean
         Try
 
             gf_ValidateUserSecurities = True

@@ -30,7 +30,7 @@ Public Class clsWAcquisitionGoodwill
     ''' <summary>
     ''' Sets up the entity, goodwill and investment lookups for the current group.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboGoodWill As DrateTix.FMerge_LookUp, ByRef cboInvestment As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboGoodWill As DrateTix.FMerge_LookUp, ByRef cboInvestment As DrateTix.FMerge_LookUp) As Boolean
         With cboEntity
             .ConnectionString = clsConnection.strConnection
             ' DISTINCT is needed because the join returns one row per history record. Entities
@@ -81,7 +81,7 @@ Public Class clsWAcquisitionGoodwill
     ''' Fills the shareholding lookup with three rows for the entity: immediate, intermediate and
     ''' ultimate holding. A NULL holding shows as 0, and an unknown entity gives no rows.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboPercentageShareHolding As DrateTix.FMerge_LookUp, ByRef sEntityCode As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPercentageShareHolding As DrateTix.FMerge_LookUp, ByRef sEntityCode As String) As Boolean
         Dim sSql As String
         Try
             sSql = "WITH Share(Type, PercentageShare) AS " & _
@@ -621,7 +621,7 @@ Public Class clsWAcquisitionGoodwill
     ''' Splits the journal into the investment amount, the goodwill amount and a grid of every other
     ''' tagged line, each shown as debit minus credit.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_IntializeForm(ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, _
                                         ByRef cboGoodwill As DrateTix.FMerge_LookUp, _
                                             ByRef cboInvestment As DrateTix.FMerge_LookUp, _
                                                 ByRef txtInvestment As DrateTix.FMerge_NumberBox, _
@@ -712,7 +712,7 @@ Public Class clsWAcquisitionGoodwill
     ''' Loads the stored import rate for the entity, date, import type and period into numAcqRate.
     ''' If there is no matching row, the box keeps its current value.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef dtDate As DateTimePicker, ByRef sImportType As String, ByRef numAcqRate As DrateTix.FMerge_NumberBox) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef dtDate As DateTimePicker, ByRef sImportType As String, ByRef numAcqRate As DrateTix.FMerge_NumberBox) As Boolean
         Dim dsTemp As DataSet
         Dim sSQL As String
 

@@ -17,7 +17,7 @@ Public Class clsWAssociatedGoodwill : Inherits clsWProcessAssociate
     ''' </summary>
     Dim pclsChartOfAccount As New clsCOA_LevelFour
 
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                      ByRef cboGoodWill As DrateTix.FMerge_LookUp, _
                                      ByRef cboInvestment As DrateTix.FMerge_LookUp) As Boolean
         '---------------------------------------------------------------------------

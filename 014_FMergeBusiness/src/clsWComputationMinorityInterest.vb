@@ -77,7 +77,7 @@ Public Class clsWComputationMinorityInterest : Inherits clsWProcessAssociate
 
         End Try
     End Function
-    Public Function gf_IntializeForm(ByRef cboPercentageShareHolding As DrateTix.FMerge_LookUp, ByRef sEntityCode As String, Optional ByRef blnIsProofOfMI As Boolean = False) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPercentageShareHolding As DrateTix.FMerge_LookUp, ByRef sEntityCode As String, Optional ByRef blnIsProofOfMI As Boolean = False) As Boolean
         Dim sSQLCmd As String
 
         Try
@@ -684,7 +684,7 @@ Public Class clsWComputationMinorityInterest : Inherits clsWProcessAssociate
     ''' Summarises dgResult into dgCalculation plus the investment and goodwill boxes, listing every
     ''' other account by its net debit minus credit.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_IntializeForm(ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, _
                                      ByRef cboGoodwill As DrateTix.FMerge_LookUp, _
                                      ByRef txtInvestment As DrateTix.FMerge_TextBox, _
                                      ByRef dgCalculation As DrateTix.FMerge_DataGridViewEntry, _

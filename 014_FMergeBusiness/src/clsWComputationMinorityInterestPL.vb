@@ -13,7 +13,7 @@ Public Class clsWComputationMinorityInterestPL
     ''' type 5 are left out of the entity list. Income statement accounts are limited to level-one
     ''' code 97 and balance sheet accounts to code 59.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                ByRef cboIncomeStatement As DrateTix.FMerge_LookUp, _
                                ByRef cboBalanceSheet As DrateTix.FMerge_LookUp) As Boolean
 

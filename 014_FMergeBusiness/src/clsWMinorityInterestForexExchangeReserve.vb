@@ -19,7 +19,7 @@ Public Class clsWMinorityInterestForexExchangeReserve
     ''' Points the company lookup and the two account lookups at the group in gCompanyCode. Each
     ''' lookup returns its Description column as its value.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, _
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, _
                                      ByRef cboMinorityInterest As DrateTix.FMerge_LookUp, _
                                      ByRef cboExchangeReserve As DrateTix.FMerge_LookUp) As Boolean
         Try

@@ -17,7 +17,7 @@ Public Class clsWPiecemealAssociatedDisposal
     ''' Entities with EntityTypeCode 5 are left out. The gain lookup only offers accounts whose
     ''' level-one code is between 60 and 90.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, ByRef cboGain As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, ByRef cboGain As FMerge_LookUp) As Boolean
         Try
             With cboEntity
                 .ConnectionString = strConnection
@@ -587,7 +587,7 @@ Public Class clsWPiecemealAssociatedDisposal
     ''' This overload fills the summary text boxes from the figures and the result grid built by
     ''' gf_Generate_Journal.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef numDisposalProceed As FMerge_NumberBox, _
+    Public Overloads Function gf_IntializeForm(ByRef numDisposalProceed As FMerge_NumberBox, _
                                      ByRef txtDisposalProceed As FMerge_TextBox, _
                                      ByRef txtCostOfInvestment As FMerge_TextBox, _
                                      ByRef numAcquisition As FMerge_NumberBox, _

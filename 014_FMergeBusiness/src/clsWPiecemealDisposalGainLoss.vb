@@ -30,7 +30,7 @@ Public Class clsWPiecemealDisposalGainLoss
         Return Convert.ToString(objValue).Replace("'", "''")
     End Function
 
-    Public Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboGoodWill As DrateTix.FMerge_LookUp, ByRef cboReserve As DrateTix.FMerge_LookUp, ByRef cboAmortised As DrateTix.FMerge_LookUp, Optional ByRef blnIsGainLoss As Boolean = False) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboGoodWill As DrateTix.FMerge_LookUp, ByRef cboReserve As DrateTix.FMerge_LookUp, ByRef cboAmortised As DrateTix.FMerge_LookUp, Optional ByRef blnIsGainLoss As Boolean = False) As Boolean
         Try
             With cboEntity
                 .ConnectionString = clsConnection.strConnection
@@ -723,7 +723,7 @@ Public Class clsWPiecemealDisposalGainLoss
     ''' Fills the summary boxes from the entered figures and numPostAcq. The option that is checked
     ''' decides which adjustment boxes are filled.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef numDisposalProceed As DrateTix.FMerge_NumberBox, _
+    Public Overloads Function gf_IntializeForm(ByRef numDisposalProceed As DrateTix.FMerge_NumberBox, _
             ByRef txtDisposalProceed As DrateTix.FMerge_TextBox, _
             ByRef txtCostOfInvestment As DrateTix.FMerge_TextBox, _
             ByRef numAcquisition As DrateTix.FMerge_NumberBox, _

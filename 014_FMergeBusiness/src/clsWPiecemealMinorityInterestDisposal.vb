@@ -7,7 +7,7 @@ Public Class clsWPiecemealMinorityInterestDisposal
 #End Region
 
 #Region "Initialisation & Closing"
-    Public Function gf_IntializeForm(ByRef cboGoodWill As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboGoodWill As DrateTix.FMerge_LookUp) As Boolean
         Try
             With cboGoodWill
                 .ConnectionString = clsConnection.strConnection

@@ -20,7 +20,7 @@ Public Class clsWPiecemealOtherInvestmentDisposal
     ''' Sets up the gain or loss account picker. Nothing is returned explicitly, so the result is
     ''' always False.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboGain As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboGain As DrateTix.FMerge_LookUp) As Boolean
         Try
             With cboGain
                 .ConnectionString = clsConnection.strConnection
@@ -611,7 +611,7 @@ Public Class clsWPiecemealOtherInvestmentDisposal
     ''' Fills the summary boxes: company gain = proceeds − cost, and group gain = the value from
     ''' gf_Generate_Journal. Errors are swallowed and nothing is returned.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef numDisposalProceed As DrateTix.FMerge_NumberBox, _
+    Public Overloads Function gf_IntializeForm(ByRef numDisposalProceed As DrateTix.FMerge_NumberBox, _
                                      ByRef txtDisposalProceed As DrateTix.FMerge_TextBox, _
                                      ByRef txtCostOfInvestment As DrateTix.FMerge_TextBox, _
                                      ByRef numAcquisition As DrateTix.FMerge_NumberBox, _

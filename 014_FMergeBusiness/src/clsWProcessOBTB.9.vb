@@ -197,9 +197,9 @@ Partial Public Class clsWProcessOBTB
     Public Function gf_WizardAcqInitialize( _
     ByRef dgvImportedPreAcq As DrateTix.FMerge_DataGridViewEntry, _
     ByRef cboEntity As DrateTix.FMerge_LookUp, _
-    ByRef dtDate As DateTimePicker, _
-    ByRef sImportType As String, _
-    ByRef dblRate As Double, _
+    Optional ByRef dtDate As DateTimePicker = Nothing, _
+    Optional ByRef sImportType As String = "", _
+    Optional ByRef dblRate As Double = 0, _
     Optional ByRef sSelectType As String = "", Optional ByRef sEntityHistoryCode As String = "" _
     ) As Boolean
         Try

@@ -13,7 +13,7 @@ Partial Public Class clsTrxDataExtractExportConsol
     ''' grid row is checked before the grid fails as a whole. The master-data lookups run only when
     ''' everything before them has passed.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                 ByRef cboFromPeriod As DrateTix.FMerge_LookUp, _
                                 ByRef cboRptGrpEntity1 As DrateTix.FMerge_LookUp, _
                                 ByRef cboRptGrpEntity2 As DrateTix.FMerge_LookUp, _

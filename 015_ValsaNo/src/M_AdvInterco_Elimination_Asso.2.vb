@@ -156,7 +156,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
         BackgroundprocessthreadBar.Start()
 
         With pclsMAdvIntercoEliminationAsso
-            If .gf_ValidateUserSecurities() = False Then Exit Sub
+            If .gf_ValidateUserSecurities(True) = False Then Exit Sub
             If .gf_Validate(objErrorProvider, txtIntercoDesc, cboInvestingCo, cboAggregate, txtUnrealProfitAggregateCode, dgDetailEntry, sInterCoCode, dgCOASelect, TabEntityCOASelection, cboAllocateSegment, dgvShareholding, dgCOA, btnAutoGen, cboTaxRateCategory, dgvEffectivePercentage) Then
                 With pclsTrxInterco
                     ' The account exclusions are checked only after the main validation passes,

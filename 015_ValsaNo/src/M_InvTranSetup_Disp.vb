@@ -158,7 +158,7 @@ Public Class M_InvTranSetup_Disp
     Private Sub M_InvTranSetup_Disp_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
         ' The permission check runs after the form is shown, and closes the form when viewing is
         ' not allowed.
-        If gf_ValidateAllowViewForm(expFormName:="AdvInterCoSetup", expCloseForm:=True) = False Then
+        If gf_ValidateAllowViewForm("AdvInterCoSetup", UserGroupId, False) = False Then
             Me.Close()
         End If
     End Sub

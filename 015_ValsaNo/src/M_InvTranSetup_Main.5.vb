@@ -20,7 +20,7 @@ Partial Public Class M_InvTranSetup_Main
                 ' the save with nothing stored.
                 If .gf_ValidateUserSecurities(True) = True Then
 
-                    If .gf_Validate(ErrorProvider:=ErrorProvider, txtCode:=txtCode, txtDescription:=txtDesc, strFinCode:=sFinCode, _
+                    If .gf_Validate(ErrorProvider:=ErrorProvider, txtCode:=txtCode, txtDesc:=txtDesc, sFinCode:=sFinCode, _
                                                 cboPeriod:=cboPeriod, cboSellingEntity:=cboSellingEntity, cboBuyingEntity:=cboBuyingEntity, _
                                                 rbtnInvToPPE:=rbtnInvToPPE, cboSales:=cboSales, cboPurchaseOriCost:=cboPurchaseOriCost, cboOriAccDepn:=cboOriAccDepn, _
                                                 cboUnrealProf:=cboUnrealProf, txtUnrealProf:=txtUnrealProf, cboTaxRateCategory:=cboTaxRateCategory, cboDeferTax:=cboDeferTax, _
@@ -28,25 +28,25 @@ Partial Public Class M_InvTranSetup_Main
                                                 txtVariance:=txtVariance, txtRemainUsefulLife:=txtRemainUsefulLife, tabAdvanceInterco:=tabAdvanceInterco, _
                                                 cboInvestingCo:=cboInvestingCo, cboTaxExpRealisation:=cboTaxExpRealisation, blnTransactionSave:=blnTransactionSave, cboRevisePeriod:=cboRevisePeriod) = True Then
 
-                        If .gf_ValidateUsefulLife(ErrorProvider:=ErrorProvider, strFinCode:=sFinCode, iPeriodLapsed:=iPeriodLapsed, iRemainUsefulLife:=iRemainUsefulLife, _
+                        If .gf_ValidateUsefulLife(ErrorProvider:=ErrorProvider, sFinCode:=sFinCode, iPeriodLapsed:=iPeriodLapsed, iRemainUsefulLife:=iRemainUsefulLife, _
                                                         txtRemainUsefulLife:=txtRemainUsefulLife, tabAdvanceInterco:=tabAdvanceInterco, cboRevisePeriod:=cboRevisePeriod, _
                                                         txtExistUsefulLife:=txtExistUsefulLife, txtRevisedUsefulLife:=txtRevisedUsefulLife, _
                                                         blnTransactionSave:=blnTransactionSave, chkInfiniteUsefulLife:=chkInfiniteUsefulLife) = True Then
 
 
-                            If .gf_ValidateAmortizeSchedule(strFinCode:=sFinCode, ErrorProvider:=ErrorProvider, txtOpening:=txtOpening, tabAdvanceInterco:=tabAdvanceInterco, _
+                            If .gf_ValidateAmortizeSchedule(sFinCode:=sFinCode, ErrorProvider:=ErrorProvider, txtOpening:=txtOpening, tabAdvanceInterco:=tabAdvanceInterco, _
                                                              txtAmoPerPeriod:=txtAmoPerPeriod, txtAmoLastPeriod:=txtAmoLastPeriod, blnTransactionSave:=blnTransactionSave, _
-                                                             blnValidateAmort:=True, chkInfiniteUsefulLife:=chkInfiniteUsefulLife) = True Then
+                                                             blnSaveRecord:=True, chkInfiniteUsefulLife:=chkInfiniteUsefulLife) = True Then
 
                                 If .gf_ValidateUsefulLifeDisp(ErrorProvider:=ErrorProvider, dtDispAdjMain:=dtDispAdjMain, dtDispSchedule:=dtDispSchedule, iPeriodLapsed:=iPeriodLapsed, iRemainUsefulLife:=iRemainUsefulLife, _
-                                                            strFinCode:=sFinCode, txtRemainUsefulLife:=txtRemainUsefulLife, tabAdvanceInterco:=tabAdvanceInterco, _
+                                                            sFinCode:=sFinCode, txtRemainUsefulLife:=txtRemainUsefulLife, tabAdvanceInterco:=tabAdvanceInterco, _
                                                             blnTransactionSave:=blnTransactionSave, txtExistUsefulLife:=txtExistUsefulLife, txtRevisedUsefulLife:=txtRevisedUsefulLife, cboRevisePeriod:=cboRevisePeriod, _
                                                             chkInfiniteUsefulLife:=chkInfiniteUsefulLife) = True Then
 
                                     ' A result other than True ends the save before the wait
                                     ' cursor and splash thread start, so there is nothing to
                                     ' reset.
-                                    If .SaveGenerateValidate(blnSaveGenerateValidate:=blnSaveGenerateValidate, blnTransactionSave:=blnTransactionSave, strFinCode:=sFinCode, btnGenerate:=btnGenerate, _
+                                    If .SaveGenerateValidate(blnSaveGenerateValidate:=blnSaveGenerateValidate, blnTransactionSave:=blnTransactionSave, sFinCode:=sFinCode, btnGenerate:=btnGenerate, _
                                                              btnEditAmo:=btnEditAmo, ErrorProvider:=ErrorProvider, chkInfiniteUsefulLife:=chkInfiniteUsefulLife, tabAdvanceInterco:=tabAdvanceInterco) <> True Then
                                         Exit Sub
                                     End If
@@ -62,11 +62,11 @@ Partial Public Class M_InvTranSetup_Main
                                     ' takes numUnrealProf and blnManualAmt as inputs.
                                     ps_GetUnrealProfValidatedData(numUnrealProf:=numUnrealProf, blnManualAmt:=blnManualAmt)
 
-                                    If .gf_ValidateEachLastPeriodAmt(ErrorProvider:=ErrorProvider, strFinCode:=sFinCode, blnValidateEachLast:=True, txtOpening:=txtOpening, _
+                                    If .gf_ValidateEachLastPeriodAmt(ErrorProvider:=ErrorProvider, sFinCode:=sFinCode, blnSaveEvent:=True, txtOpening:=txtOpening, _
                                                                iPeriodLapsed:=iPeriodLapsed, iRemainUsefulLife:=iRemainUsefulLife, txtRemainUsefulLife:=txtRemainUsefulLife, _
                                                                tabAdvanceInterco:=tabAdvanceInterco, cboRevisePeriod:=cboRevisePeriod, txtExistUsefulLife:=txtExistUsefulLife, _
                                                                txtRevisedUsefulLife:=txtRevisedUsefulLife, blnTransactionSave:=blnTransactionSave, _
-                                                               txtAmoPerPeriod:=txtAmoPerPeriod, txtAmoLastPeriod:=txtAmoLastPeriod, chkManualAmt:=chkManualAmt, iLatestChangeEachPeriodAmt:=iLatestChangeEachPeriodAmt, _
+                                                               txtPerPeriod:=txtAmoPerPeriod, txtLastPeriod:=txtAmoLastPeriod, chkManualAmt:=chkManualAmt, iLatestChangeEachPeriodAmt:=iLatestChangeEachPeriodAmt, _
                                                                iLatestChangeLastPeriodAmt:=iLatestChangeLastPeriodAmt, numUnrealProf:=numUnrealProf, btnEditAmo:=btnEditAmo, blnGenerateAmortized:=blnGenerateAmortized, chkInfiniteUsefulLife:=chkInfiniteUsefulLife, _
                                                                blnManualAmt:=blnManualAmt) = True Then
 
@@ -82,15 +82,15 @@ Partial Public Class M_InvTranSetup_Main
                                         l_SplashThread.IsBackground = True
                                         l_SplashThread.Start()
 
-                                        If .gf_SaveRecord(sFinCode:=sFinCode, dgvJournalEntry:=dgvJournalEntry, cboSellingEntity:=cboSellingEntity, cboBuyingEntity:=cboBuyingEntity, amoPeriod:=cboPeriod, _
-                                                           txtCode:=txtCode, txtDescription:=txtDesc, rbtnInvToPPE:=rbtnInvToPPE, cboSales:=cboSales, txtSalesDisposalProceed:=txtSalesDisposalProceed, _
+                                        If .gf_SaveRecord(sFinCode:=sFinCode, dgvJournalEntry:=dgvJournalEntry, cboSellingEntity:=cboSellingEntity, cboBuyingEntity:=cboBuyingEntity, cboPeriod:=cboPeriod, _
+                                                           txtCode:=txtCode, txtDesc:=txtDesc, rbtnInvToPPE:=rbtnInvToPPE, cboSales:=cboSales, txtSalesDisposalProceed:=txtSalesDisposalProceed, _
                                                            cboPurchaseOriCost:=cboPurchaseOriCost, txtPurchaseOriCost:=txtPurchaseOriCost, cboOriAccDepn:=cboOriAccDepn, txtOriAccDepn:=txtOriAccDepn, _
                                                             cboUnrealProf:=cboUnrealProf, txtUnrealProf:=txtUnrealProf, cboTaxRateCategory:=cboTaxRateCategory, txtTaxRateCategory:=txtTaxRateCategory, _
                                                            cboDeferTax:=cboDeferTax, txtDeferTax:=txtDeferTax, cboTaxExp:=cboTaxExp, cboDepn:=cboDepn, cboAccDepn:=cboAccDepn, iLatestChangeEachPeriodAmt:=iLatestChangeEachPeriodAmt, _
                                                            iLatestChangeLastPeriodAmt:=iLatestChangeLastPeriodAmt, txtOpening:=txtOpening, ErrorProvider:=ErrorProvider, chkHistoricalRecord:=chkHistoricalRecord, _
                                                            dsAmortize:=dsAmortize, dtUsefulLife:=dtUsefulLife, blnTransactionSave:=blnTransactionSave, numUnrealProfOpeningBal:=numUnrealProfOpeningBal, _
                                                            dtEditAdjMain:=dtEditAdjMain, dtEditAdjDetail:=dtEditAdjDetail, cboRevisePeriod:=cboRevisePeriod, txtAmoLastPeriod:=txtAmoLastPeriod, _
-                                                           txtAmoPerPeriod:=txtAmoPerPeriod, txtOpeningDeferTax:=txtOpeningDeferTax, numDTAOpeningBal:=numDTAOpeningBal, cboInvestingCo:=cboInvestingCo, strFormName:=Me.Name, chkInfiniteUsefulLife:=chkInfiniteUsefulLife, cboTaxExpRealisation:=cboTaxExpRealisation, dtDispAdjMain:=dtDispAdjMain, dtDispAdjDetail:=dtDispAdjDetail) = True Then
+                                                           txtAmoPerPeriod:=txtAmoPerPeriod, txtOpeningDeferTax:=txtOpeningDeferTax, numDTAOpeningBal:=numDTAOpeningBal, cboInvestingCo:=cboInvestingCo, sFormName:=Me.Name, chkInfiniteUsefulLife:=chkInfiniteUsefulLife, cboTaxExpRealisation:=cboTaxExpRealisation, dtDispAdjMain:=dtDispAdjMain, dtDispAdjDetail:=dtDispAdjDetail) = True Then
 
                                             ' This reads dtEditAdjMain, dtUsefulLife,
                                             ' dtDispAdjMain and blnGenerateAmortized. It must run
@@ -106,8 +106,8 @@ Partial Public Class M_InvTranSetup_Main
                                             blnLoadForm = True
 
                                             .gf_IntializeForm(dgvSummary:=dgvSummary, dgvJournalEntry:=dgvJournalEntry, dgvAmoSchedule:=dgvAmoSchedule, cboPeriod:=cboPeriod, cboSellingEntity:=cboSellingEntity, cboBuyingEntity:=cboBuyingEntity, _
-                                                              cboRevisePeriod:=cboRevisePeriod, cboReviseYear:=cboReviseYear, cboYearFilter:=cboYearFilter, btnNextYear:=btnNextYear, btnPrevYear:=btnPrevYear, btnFirstYear:=btnFirstYear, _
-                                                              btnLastYear:=btnLastYear, dtUsefulLife:=dtUsefulLife, dtEditAdjMain:=dtEditAdjMain, dtEditAdjDetail:=dtEditAdjDetail, cboInvestingCo:=cboInvestingCo, cboYear:=cboYear, strFormName:=Me.Name, dgvDispSchedule:=dgvDispSchedule, _
+                                                              cboRevisedPeriod:=cboRevisePeriod, cboRevisedYear:=cboReviseYear, cboYearFilter:=cboYearFilter, btnNextYear:=btnNextYear, btnPrevYear:=btnPrevYear, btnFirstYear:=btnFirstYear, _
+                                                              btnLastYear:=btnLastYear, dtUsefulLife:=dtUsefulLife, dtEditAdjMain:=dtEditAdjMain, dtEditAdjDetail:=dtEditAdjDetail, cboInvestingCo:=cboInvestingCo, cboYear:=cboYear, sFormName:=Me.Name, dgvDispSchedule:=dgvDispSchedule, _
                                                               cboDispYearFilter:=cboDispYearFilter, btnDispNextYear:=btnDispNextYear, btnDispPrevYear:=btnDispPrevYear, btnDispFirstYear:=btnDispFirstYear, btnDispLastYear:=btnDispLastYear, dtDispAdjMain:=dtDispAdjMain, _
                                                               dtDispAdjDetail:=dtDispAdjDetail, dtDispSchedule:=dtDispSchedule)
 
@@ -234,7 +234,7 @@ Partial Public Class M_InvTranSetup_Main
                 Dim strFinPeriodCode As String = ""
                 Dim strCurrentPeriodFinanCode As String = "0"
                 Dim dsCal As New DataSet
-                strCurrentPeriodFinanCode = pclsMInvTranSetupMain.sFinCurrentPeriodCode()
+                strCurrentPeriodFinanCode = pclsMInvTranSetupMain.sFinCurrentPeriodCode
                 If dtEditAdjMain.Rows.Count > 0 Or dtUsefulLife.Rows.Count > 0 Or dtDispAdjMain.Rows.Count > 0 Then
                     ' Only amendments, useful-life revisions and disposals dated after the current
                     ' period are collected. Those periods must be opened later to update

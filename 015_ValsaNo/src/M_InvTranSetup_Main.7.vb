@@ -18,7 +18,7 @@ Partial Public Class M_InvTranSetup_Main
         Dim dblUnrealProfOpeningBal As Double
         With pclsMInvTranSetupMain
             If clsData.gf_NavigateRecord(mblnDirty) = Windows.Forms.DialogResult.Yes Then
-                If .gf_ValidateUserSecurities() Then
+                If .gf_ValidateUserSecurities(True) Then
 
                     If .gf_Validate(ErrorProvider, txtCode, txtDesc, sFinCode, cboPeriod, _
                     cboSellingEntity, cboBuyingEntity, rbtnInvToPPE, cboSales, cboPurchaseOriCost, _

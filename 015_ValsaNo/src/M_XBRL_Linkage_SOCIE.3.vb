@@ -235,9 +235,9 @@ Partial Public Class M_XBRL_Linkage_SOCIE
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click
         With pclsMXBRLLinkageCOA
-            If .gf_ValidateUserSecurities() Then
+            If .gf_ValidateUserSecurities(False) Then
                 If gf_DeleteInfo(CType(iDeleteDirty, clsData.Modified)) = Windows.Forms.DialogResult.Yes Then
-                    If .gf_DeleteRecord(sFinCode) Then
+                    If .gf_DeleteRecord(sFinCode, "0", True, True, Me.Name) Then
                         bIsLoadForm = True
                         gs_ClearForm()
                         pclsMXBRLLinkageCOA.gf_ClearForm(Me)

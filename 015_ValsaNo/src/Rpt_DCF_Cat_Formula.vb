@@ -20,12 +20,12 @@ Public Class Rpt_DCF_Cat_Formula
             ' never blocked.
             If Me.chkSaveUponClosing.Checked = True Then
                 'Initial
-                FMergeBusiness.clsRptFormSetting.gs_Save_Rpt_DCF_Cat_Formula(Name:=Me.Name, _
-                                                                             lkCombobox01:=cboGroup, _
-                                                                             lkCombobox02:=cboEntity, _
-                                                                             cboParameterType:=cboType, _
+                FMergeBusiness.clsRptFormSetting.gs_Save_Rpt_DCF_Cat_Formula(sFormName:=Me.Name, _
+                                                                             cboGroup:=cboGroup, _
+                                                                             cboEntity:=cboEntity, _
+                                                                             cboType:=cboType, _
                                                                              chkShowAll:=chkShowAll, _
-                                                                             lkCboMultiReportCategory:=cboDCFTranxCat)
+                                                                             cboDCFTranxCat:=cboDCFTranxCat)
 
                 'Save the dataset
                 FMergeBusiness.clsRptFormSetting.gf_SaveDataSet()
@@ -50,11 +50,11 @@ Public Class Rpt_DCF_Cat_Formula
         FMergeBusiness.clsRptFormSetting.gf_initializeCheckBox(Me.chkSaveUponClosing)
         ' Saved settings are restored only after the lookups and the save check box are
         ' initialised.
-        FMergeBusiness.clsRptFormSetting.FormLoad_PreviousFormSetting(Form:=Me, Name:=Me.Name)
+        FMergeBusiness.clsRptFormSetting.FormLoad_PreviousFormSetting(inForm:=Me, sFormName:=Me.Name, blnDetail:=False)
 
         'Get Function Code
-        If Not FMergeBusiness.clsData.gf_ValidateAllowViewForm(FunctionCode:="CashFlowRpt", _
-                                                                UserGroupID:=FMergeBusiness.clsData.UserGroupId) Then
+        If Not FMergeBusiness.clsData.gf_ValidateAllowViewForm(sCode:="CashFlowRpt", _
+                                                                sGroupId:=FMergeBusiness.clsData.UserGroupId) Then
             ' The view-rights check runs last, so a user without rights to CashFlowRpt sees the
             ' form close during load.
             Me.Close()

@@ -221,12 +221,12 @@ Public Class Trx_BatchImportTB_MultiPeriod
             With dgvDetails
                 ' Only visible rows have their status and progress cleared; hidden rows keep the
                 ' values from a previous run.
-                If .DataGridView.Rows.Count > 0 Then
-                    For i As Integer = 0 To .DataGridView.Rows.Count - 1
-                        If .DataGridView.Rows(i).Visible Then
-                            .DataGridView.Rows(i).Cells("Status").Value = ""
-                            .DataGridView.Rows(i).Cells("Progress").Value = 0
-                            .DataGridView.Rows(i).Cells("Status").Style.BackColor = Color.White
+                If .Rows.Count > 0 Then
+                    For i As Integer = 0 To .Rows.Count - 1
+                        If .Rows(i).Visible Then
+                            .Rows(i).Cells("Status").Value = ""
+                            .Rows(i).Cells("Progress").Value = 0
+                            .Rows(i).Cells("Status").Style.BackColor = Color.White
                         End If
                     Next
                 End If
@@ -244,7 +244,7 @@ Public Class Trx_BatchImportTB_MultiPeriod
                     If clsData.gf_ValidateYearLock(objError, cboPeriod) Then
                         Dim blnCanProcess As Boolean = True
                         Dim blnCheckProcess As Boolean = True
-                        For i As Integer = 0 To dgvDetails.DataGridView.Rows.Count - 1
+                        For i As Integer = 0 To dgvDetails.Rows.Count - 1
                             ' Reset for each row so that one row being skipped does not carry over
                             ' to the next.
                             blnCheckProcess = True

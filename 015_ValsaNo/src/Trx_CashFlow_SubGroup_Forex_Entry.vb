@@ -544,7 +544,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
 
     Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click
         With pclsTrxCashFlowSubGroupForexEntry
-            If .gf_ValidateUserSecurities() = True Then
+            If .gf_ValidateUserSecurities(False) = True Then
                 If clsData.gf_DeleteTrans(iDeleteDirty) = Windows.Forms.DialogResult.Yes Then
 
                     ' Order matters: security check, user confirmation, record validation, then

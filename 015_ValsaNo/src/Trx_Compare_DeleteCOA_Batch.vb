@@ -13,7 +13,7 @@ Public Class Trx_Compare_DeleteCOA_Batch
 
         ' On a failed security check, load stops before the lookups and grid are set up, and the
         ' grid stays hidden.
-        If Not (pclsTrxCompareDeleteBatch.gf_ValidateUserSecurities()) Then
+        If Not (pclsTrxCompareDeleteBatch.gf_ValidateUserSecurities(False)) Then
             Exit Sub
         End If
 
@@ -94,7 +94,7 @@ Public Class Trx_Compare_DeleteCOA_Batch
         BackgroundThread.Start()
         Try
 
-            If pclsTrxCompareDeleteBatch.gf_ValidateUserSecurities() Then
+            If pclsTrxCompareDeleteBatch.gf_ValidateUserSecurities(False) Then
                 With pclsTrxCompareDeleteBatch
                     If .gf_Validate(ErrorProvider, chkShowAll, dgvDetails) Then
                         With dgvDetails

@@ -15,7 +15,7 @@ Partial Public Class Trx_SOCIEEntry
         If gf_DeleteInfo(iDeleteDirty) = MsgBoxResult.Yes Then
             With pclsTrxSOCIEEntry
 
-                If .gf_ValidateUserSecurities Then
+                If .gf_ValidateUserSecurities(False) Then
 
                     If .gf_ValidateRecord(ErrorProvider, sFinCode, True, cboPeriod) Then
 
@@ -97,7 +97,7 @@ Partial Public Class Trx_SOCIEEntry
         With pclsTrxSOCIEEntry
 
 
-            If .gf_ValidateUserSecurities Then
+            If .gf_ValidateUserSecurities(True) Then
 
                 If .gf_Validate(ErrorProvider, cboPeriod, cboGroup, cboEntity, cboMainCat, cboSubCat, dgvOCITranx, dgvSOCIETranx, dgvPYAdj, dgvTransferTop, tabSOCIEInput, sFinCode) Then
                     Me.Cursor = Cursors.WaitCursor
@@ -163,7 +163,7 @@ Partial Public Class Trx_SOCIEEntry
             ' current record.
             If gf_NavigateRecord(mblnDirty) = MsgBoxResult.Yes Then
 
-                If .gf_ValidateUserSecurities Then
+                If .gf_ValidateUserSecurities(True) Then
 
                     If .gf_Validate(ErrorProvider, cboPeriod, cboGroup, cboEntity, cboMainCat, cboSubCat, dgvOCITranx, dgvSOCIETranx, dgvPYAdj, dgvTransferTop, tabSOCIEInput, sFinCode) Then
 
@@ -194,7 +194,7 @@ Partial Public Class Trx_SOCIEEntry
 
             If gf_NavigateRecord(mblnDirty) = MsgBoxResult.Yes Then
 
-                If .gf_ValidateUserSecurities Then
+                If .gf_ValidateUserSecurities(True) Then
 
                     If .gf_Validate(ErrorProvider, cboPeriod, cboGroup, cboEntity, cboMainCat, cboSubCat, dgvOCITranx, dgvSOCIETranx, dgvPYAdj, dgvTransferTop, tabSOCIEInput, sFinCode) Then
 

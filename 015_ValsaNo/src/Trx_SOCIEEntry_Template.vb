@@ -759,7 +759,7 @@ Public Class Trx_SOCIEEntry_Template
             If gf_DeleteInfo(iDeleteDirty) = Windows.Forms.DialogResult.Yes Then
                 ' Deletion goes through confirmation, permission and validation in that order; any
                 ' failure leaves the form untouched.
-                If .gf_ValidateUserSecurities("SOCIETrans") = False Then Exit Sub
+                If .gf_ValidateUserSecurities("SOCIETrans", False) = False Then Exit Sub
                 If .gf_Validate(sFinTemplateCode) = False Then Exit Sub
                 If .gf_DeleteRecord(sFinTemplateCode, True, Me.Name) = True Then
                     bIsLoadForm = True

@@ -19,7 +19,7 @@ Partial Public Class clsAutomationIntercoOffset
     ''' Each main row is saved in its own transaction. Saving stops at the first failure, and rows
     ''' saved before it stay committed.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dtblIntercoOffSetMain As DataTable, ByRef dtblIntercoOffSet As DataTable, _
+    Public Overloads Function gf_SaveRecord(ByRef dtblIntercoOffSetMain As DataTable, ByRef dtblIntercoOffSet As DataTable, _
                                   ByRef cboPeriod As DrateTix.FMerge_LookUp) As Boolean
 
         Dim iIndex As Integer
@@ -53,7 +53,7 @@ Partial Public Class clsAutomationIntercoOffset
         End Try
     End Function
 
-    Private Function gf_SaveRecord(ByRef sFinCode As String, ByRef sEntityCode As String, ByRef sEntity As String, _
+    Private Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef sEntityCode As String, ByRef sEntity As String, _
                         ByRef sIsReference As String, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                         ByRef dtblIntercoOffSet As DataTable, ByRef sContraEntityCode As String) As Boolean
 

@@ -1,7 +1,6 @@
 Imports FMergeBusiness.clsData
 Imports FMergeBusiness.clsConnection
 Imports FMergeBusiness.clsError
-Imports RalviRel.GlobalModule
 Imports FMergeBusiness
 
 Imports DrateTix.FMerge_DataGridViewEntry

@@ -337,7 +337,7 @@ Partial Public Class clsMInterCoDivMain : Inherits clsData
                     " WHERE Fin_InterCoDiv_Code = '" & sSafeFinCode & "' ORDER BY CAST(B.COA_Code AS NUMERIC(22,0)), CAST(C.COA_Code AS NUMERIC(22,0))"
             ds.Dispose()
             ds = gf_NewExecuteDataset(sSql)
-            gs_RetrieveRecord_CFTrfDataGrid(ds, dgvCFTrfGroup)
+            gs_RetrieveRecord_CFTrfDataGrid(ds, dgvCFTrfGroup, False)
 
             ' Default payment and receipt rates go in before the movement rows below overwrite the
             ' amount, rate and editability fields they cover.

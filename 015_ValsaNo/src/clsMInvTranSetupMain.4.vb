@@ -1,7 +1,6 @@
 Imports FMergeBusiness.clsConnection
 Imports FMergeBusiness.clsData
 Imports FMergeBusiness.clsExtended
-Imports RalviRel.GlobalModule
 Imports DrateTix
 
 Partial Public Class clsMInvTranSetupMain

@@ -17,13 +17,13 @@ Partial Public Class clsMInvTranSetupMain
             ErrorProvider.Clear()
             gf_Validate = True
 
-            If unSafe_Text(txtCode.Text.Trim) = "" Then
+            If txtCode.Text.Trim = "" Then
                 ErrorProvider.SetError(txtCode, resourcesError.GetString("InvalidCode"))
                 gf_Validate = False
                 Exit Function
             End If
 
-            If unSafe_Text(txtDesc.Text.Trim) = "" Then
+            If txtDesc.Text.Trim = "" Then
                 ErrorProvider.SetError(txtDesc, resourcesError.GetString("InvalidRegionDescription"))
                 gf_Validate = False
                 Exit Function

@@ -676,9 +676,9 @@ EndWithDL:
         Try
             gf_ValidateUserSecurities = True
             If blnIsSave Then
-                gf_ValidateUserSecurities = clsData.gf_ValidateAllowSaveForm("SOCIESetup")
+                gf_ValidateUserSecurities = clsData.gf_ValidateAllowSaveForm("SOCIESetup", clsData.UserGroupId)
             Else
-                gf_ValidateUserSecurities = clsData.gf_ValidateAllowDeleteForm("SOCIESetup")
+                gf_ValidateUserSecurities = clsData.gf_ValidateAllowDeleteForm("SOCIESetup", clsData.UserGroupId)
             End If
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)

@@ -10,6 +10,12 @@ Imports DrateTix
 Public Class clsMSOCIETranxSub
     Inherits clsData
 
+    ' Which field the duplicate check compares: 0 the Code column, otherwise Description.
+    Enum validationType
+        typeCode
+        typeDescription
+    End Enum
+
 #Region " Overridable Functions "
     ''' <summary>
     ''' These base overrides are empty and return False. The overloads below take the form's

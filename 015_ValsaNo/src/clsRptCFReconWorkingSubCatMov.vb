@@ -171,7 +171,7 @@ Public Class clsRptCFReconWorkingSubCatMov
             ' The header is the option text followed by the period end date as a two-digit day,
             ' full month name and four-digit year. If the end date cannot be converted, the
             ' exception goes to the Catch below and no report is shown.
-            sheader = cboOptionType.Text + " " + Format(CDate(pclsPeriod.gf_RetrieveRecord(pFinPeriod.Value, "EndDate")), "dd MMMM yyyy")
+            sheader = cboOptionType.Text + " " + Strings.Format(CDate(pclsPeriod.gf_RetrieveRecord(pFinPeriod.Value, "EndDate")), "dd MMMM yyyy")
 
             dstResult = gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, sStoredProcedure, New SqlParameter() {pGroupCode, pEntityCode, pIsGroup, pOptionType, pFinPeriod, pSubCat, pIntercoCF1, pIntercoCF2, pIntercoCF3, pIntercoCF4, pIntercoCF5, pIntercoCF6, pIntercoCF7, pIntercoCF8, pIntercoCF9, pHideSubEntityNoData, pRptOption})
 

@@ -642,10 +642,10 @@ Public Class clsSOCIEMainCategory
             gf_ValidateUserSecurities = True
 
             If blnIsSave = True Then
-                gf_ValidateUserSecurities = gf_ValidateAllowSaveForm(CheckProgramOnForm("SOCIESetup"), UserGroupId)
+                gf_ValidateUserSecurities = gf_ValidateAllowSaveForm("SOCIESetup", UserGroupId)
 
             Else
-                gf_ValidateUserSecurities = gf_ValidateAllowDeleteForm(CheckProgramOnForm("SOCIESetup"), UserGroupId)
+                gf_ValidateUserSecurities = gf_ValidateAllowDeleteForm("SOCIESetup", UserGroupId)
 
             End If
 

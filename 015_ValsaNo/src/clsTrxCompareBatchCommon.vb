@@ -226,7 +226,7 @@ Public Class clsTrxCompareBatchCommon
             End If
 
         Catch ex As Exception
-            Call gf_ErrorHandler(ex)
+            Call gclsError.gf_ErrorHandler(ex)
             Return False
         End Try
     End Function
@@ -240,7 +240,7 @@ Public Class clsTrxCompareBatchCommon
 
             Return gf_ValidateAllowProcessForm("CompareModuleTranx", UserGroupId)
         Catch ex As Exception
-            Call gf_ErrorHandler(ex)
+            Call gclsError.gf_ErrorHandler(ex)
             Return False
         End Try
     End Function
@@ -268,7 +268,7 @@ Public Class clsTrxCompareBatchCommon
 
             Return gf_Validate
         Catch ex As Exception
-            Call gf_ErrorHandler(ex)
+            Call gclsError.gf_ErrorHandler(ex)
             gf_Validate = False
         End Try
     End Function
@@ -451,7 +451,7 @@ Public Class clsTrxCompareBatchCommon
 
             ' Only a run with no matches shows a message.
             If iMatchCount = 0 Then
-                Call gf_ErrorHandler("NoFileNameMatch", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Call gclsError.gf_ErrorHandler("NoFileNameMatch", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             Else
                 ' ChkAll is set to True before matching. It is cleared only when at least one file

@@ -1,4 +1,3 @@
-Imports RalviRel.GlobalModule
 Imports RalviRel.clsLanguage
 Imports FMergeBusiness
 Imports FMergeBusiness.clsExtended

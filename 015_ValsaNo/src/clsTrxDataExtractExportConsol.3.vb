@@ -11,7 +11,7 @@ Partial Public Class clsTrxDataExtractExportConsol
 #Region "Data Extract & Export Consol"
 
 #Region "Function Validate"
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtLocation As FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtLocation As FMerge_TextBox) As Boolean
         Try
             ' The result defaults to True. Each failed rule sets the error on the text box and
             ' returns False, and an exception is reported and also returns False.
@@ -37,7 +37,7 @@ Partial Public Class clsTrxDataExtractExportConsol
     ''' The entity checks run only when the pack has a template with DataSource 200 or 220.
     ''' Otherwise the function returns True without reading any entity lookup.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboTemplatePack As FMerge_LookUp, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef cboTemplatePack As FMerge_LookUp, _
                                 ByRef cboBudgetRptGrpEntity1 As FMerge_LookUp, _
                                 ByRef cboBudgetRptGrpEntity2 As FMerge_LookUp, _
                                 ByRef cboRptGrpEntity1 As FMerge_LookUp, _

@@ -9,6 +9,12 @@ Imports Microsoft.Office.Interop
 Partial Public Class clsTrxTBRawDataConveter
     Inherits FMergeBusiness.clsData
 
+    ' What gf_RetrieveDeleteRecord returns: 1 when the batch is there, as its callers test, else 0.
+    Enum BusinessStatus
+        NoDataFound = 0
+        Ok = 1
+    End Enum
+
     Dim pclsWProcessTB As New clsWProcessTB
     Dim pclsWProcessOBTB As New clsWProcessOBTB
     Public pgTransactionYearType As String

@@ -80,7 +80,7 @@ Partial Public Class clsAutomationAdvInterCoStock
                         cmdNCIISCode.Value = Trim(FMergeBusiness.clsExtended.IsDBStrNull(.Rows(i).Item("Fin_NCIIS_Code")))
 
                         '-------audit trail log
-                        If clsExtended.gf_AuditTrialInsert("M_AdvInterCo_Stock_Setup", "", "", "", cmdInvStockCode.Value, "", "", "", "", "", "", "", "", gsCompany, sAuditAction) = False Then
+                        If clsExtended.gf_AuditTrialInsert("M_AdvInterCo_Stock_Setup", "", "", "", cmdInvStockCode.Value, "", "", "", "", "", "", "", "", gCompanyName, sAuditAction, True) = False Then
                             blnAns = False
                             GoTo MoveNext
                         End If

@@ -13,8 +13,8 @@ Partial Public Class clsAutomationCOA
     ''' ErrorMsg columns. sErrorMsgPassIn is usually the field name inserted into the message.
     ''' </summary>
     Public Function ps_ImportCOAExcelValidation(ByRef tblErrorLog As DataTable, ByRef sColumnIndex As String, ByRef sRowCode As String, _
-                                           ByRef iErrorType As String, ByRef sErrorMsgPassIn As String, ByRef sOriWorksheetName As String, _
-                                           ByRef sControlDesc As String) As Boolean
+                                           ByRef iErrorType As String, ByRef sErrorMsgPassIn As String, Optional ByRef sOriWorksheetName As String = "", _
+                                           Optional ByRef sControlDesc As String = "") As Boolean
         Try
             Dim iCount As Integer
             Dim sErrorString As String

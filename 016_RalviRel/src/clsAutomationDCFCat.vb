@@ -2195,7 +2195,7 @@ Public Class clsAutomationDCFCat
                         prmDesc.Value = Trim(IsDBStrNull(.Rows(iRowCount).Item("TranxDesc")))
 
                         'record activities into audit trail
-                        If gf_AuditTrialInsert("M_DCF_TranxDesc", "", "", "", prmCode.Value, "", "", "", "", , "", "", "", strMsg, sAction, True, "") = False Then
+                        If gf_AuditTrialInsert("M_DCF_TranxDesc", "", "", "", prmCode.Value, "", "", "", "", "", "", "", "", strMsg, sAction, True, "") = False Then
                             ' A failed audit insert stops the save and returns False, and the
                             ' caller rolls back the transaction.
                             gf_SaveDCFTranxDescRecord = False
@@ -2333,7 +2333,7 @@ Public Class clsAutomationDCFCat
                         prmFinTranxDescCode.Value = Trim(IsDBStrNull(.Rows(iRowCount).Item("Fin_DCF_TranxDesc_Code")))
 
                         'record activities into audit trail
-                        If gf_AuditTrialInsert("M_DCF_Category", "", "", "", prmCode.Value, "", "", "", "", , "", "", "", "", sAction, True, "") = False Then
+                        If gf_AuditTrialInsert("M_DCF_Category", "", "", "", prmCode.Value, "", "", "", "", "", "", "", "", "", sAction, True, "") = False Then
                             gf_SaveDCFCatMain = False
                             Exit Function
                         End If
@@ -2698,7 +2698,7 @@ Public Class clsAutomationDCFCat
             'user will know what each sheet is used for
             gf_ChangeWorksheetName(sExportLocation, sFileName)
             'record activities into audit trail
-            If gf_AuditTrialInsert(sFormName, sExportLocation, sFileName, "", "", "", "", "", "", , "", "", "", "", "Export", False, "") = False Then
+            If gf_AuditTrialInsert(sFormName, sExportLocation, sFileName, "", "", "", "", "", "", "", "", "", "", "", "Export", False, "") = False Then
                 gf_ExportTemplate = False
                 Exit Function
             End If

@@ -182,7 +182,7 @@ Public Class clsAutomationNTFSSubCNV
 
                 'Validate excel for empty mandatory fields and data length
                 If pf_ImportNTFSSubCatCNVExcelValidation(lExcelDataset, tblErrorLog, strAddNTFSSubCatCNVName) = False Then
-                    Call pclsAutomationCOA.gf_ExportErrorWorkSheet(strOriPath, tblErrorLog, strAddNTFSSubCatCNVName, strErrorWsNme)
+                    Call pclsAutomationCOA.gf_ExportErrorWorkSheet(strOriPath, tblErrorLog, strAddNTFSSubCatCNVName, strErrorWsNme, False)
                     gclsError.gf_ErrorHandler("Import failed. One or more cells contain error." & vbCrLf & vbCrLf & "(Note: Please refer to """ & strErrorWsNme & """ worksheet for list of cells with errors.)", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                     ProgressBar.Value = 0
                     blnValidate = False
@@ -195,7 +195,7 @@ Public Class clsAutomationNTFSSubCNV
                 tblErrorLog.Rows.Clear()
 
                 If gf_ValidatedImportNTFSSubCatCNVExcel(lExcelDataset, tblErrorLog, dtblNTFSConversionRule, dtblNTFSSubCatConversion, strAddNTFSSubCatCNVName) = False Then
-                    Call pclsAutomationCOA.gf_ExportErrorWorkSheet(strOriPath, tblErrorLog, strAddNTFSSubCatCNVName, strErrorWsNme)
+                    Call pclsAutomationCOA.gf_ExportErrorWorkSheet(strOriPath, tblErrorLog, strAddNTFSSubCatCNVName, strErrorWsNme, False)
                     gclsError.gf_ErrorHandler("Import failed. One or more cells contain error." & vbCrLf & vbCrLf & "(Note: Please refer to """ & strErrorWsNme & """ worksheet for list of cells with errors.)", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                     ProgressBar.Value = 0
                     blnValidate = False
@@ -225,13 +225,13 @@ Public Class clsAutomationNTFSSubCNV
                 Application.DoEvents()
 
                 'Audit trail
-                If clsExtended.gf_AuditTrialInsert(sFormName, strOriPath, "", "", "", "", "", "", "", "", "", "", "", "", "Import") = False Then
+                If clsExtended.gf_AuditTrialInsert(sFormName, strOriPath, "", "", "", "", "", "", "", "", "", "", "", "", "Import", False) = False Then
                     gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                     ProgressBar.Value = 0
                     blnValidate = False
                 End If
 
-                If pclsAutomationNTFSNotesCNVCommon.gf_SaveConversionRecord(dtblNTFSConversionRule, dtblNTFSSubCatConversion) = False Then
+                If pclsAutomationNTFSNotesCNVCommon.gf_SaveConversionRecord(dtblNTFSConversionRule, dtblNTFSSubCatConversion, Nothing) = False Then
                     ProgressBar.Value = 0
                     blnValidate = False
                     Exit Try
@@ -1165,7 +1165,7 @@ Public Class clsAutomationNTFSSubCNV
                         'start of audit trial
                         If clsExtended.gf_AuditTrialInsert("M_NTFS_ConversionSubCat", "", "", "", prmCode.Value, _
                                                                                        "", "", "", "", "", "", "", "", _
-                                                                                       encflag, strAction) = False Then
+                                                                                       encflag, strAction, False) = False Then
                             blnValidate = False
                             Exit Function
                         End If

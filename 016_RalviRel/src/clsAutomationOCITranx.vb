@@ -309,7 +309,7 @@ Public Class clsAutomationOCITranx
 
             'Add Audit Trail when user begin import data
             'NOTE: For other import processing, this block should be only execute once if the action is not importing line by line StrExcelFileName
-            If clsExtended.gf_AuditTrialInsert(txtFrm:=sFormName, txtExcelFileName:=strFilePath, txtNewVal:="Import") = False Then
+            If clsExtended.gf_AuditTrialInsert(sFormName, strFilePath, "", "", "", "", "", "", "", "", "", "", "", "", "Import", True) = False Then
                 gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
                 gf_ImportOCITranx = False
@@ -1285,7 +1285,7 @@ Public Class clsAutomationOCITranx
 
                         ' An audit record is written for each row before its procedure runs; a
                         ' failure stops the save, and the caller rolls back.
-                        If clsExtended.gf_AuditTrialInsert("Trx_OtherCategory", , , , sqlparamOtherCategoryCode.Value, , , , , , , , , , strAction) = False Then
+                        If clsExtended.gf_AuditTrialInsert("Trx_OtherCategory", "", "", "", sqlparamOtherCategoryCode.Value, "", "", "", "", "", "", "", "", "", strAction, True) = False Then
                             gf_SaveOCIMainTranx = False
                             Exit Function
                         Else
@@ -1393,7 +1393,7 @@ Public Class clsAutomationOCITranx
                         sqlParmDescription.Value = Trim(clsExtended.IsDBStrNull(.Rows(i).Item("OtherSubCategory")))
                         sqlParmFin_OtherCategoryCode.Value = Trim(clsExtended.IsDBStrNull(.Rows(i).Item("Fin_OtherCategoryCode")))
 
-                        If clsExtended.gf_AuditTrialInsert("Trx_OtherSubCategory", , , , sqlParmOtherSubCategoryCode.Value, , , , , , , , , , lrowstate) = False Then
+                        If clsExtended.gf_AuditTrialInsert("Trx_OtherSubCategory", "", "", "", sqlParmOtherSubCategoryCode.Value, "", "", "", "", "", "", "", "", "", lrowstate, True) = False Then
                             gf_SaveOCISubTranx = False 'Import Failed if Invalid Field Security
                             Exit Function
                         Else
@@ -1524,7 +1524,7 @@ Public Class clsAutomationOCITranx
             gf_ChangeWorksheetName(strExportPath, strFilePath)
 
             'Audittrail for Export  
-            If clsExtended.gf_AuditTrialInsert(sFormName, strExportPath, strFilePath, , , , , , , , , , , , "Export", False) = False Then
+            If clsExtended.gf_AuditTrialInsert(sFormName, strExportPath, strFilePath, "", "", "", "", "", "", "", "", "", "", "", "Export", False) = False Then
                 gf_ExportTemplate = False
                 Exit Function
             End If

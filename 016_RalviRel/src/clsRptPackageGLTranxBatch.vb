@@ -1286,4 +1286,16 @@ Quit:
             gf_InitializeExcel = False
         End Try
     End Function
+
+    ''' <summary>
+    ''' Drops the tables that came back with no rows, so the report gets only the result sets that
+    ''' hold data.
+    ''' </summary>
+    Private Sub gf_RemoveEmptyTable(ByRef dsDataSet As DataSet)
+        For i As Integer = dsDataSet.Tables.Count - 1 To 0 Step -1
+            If dsDataSet.Tables(i).Rows.Count = 0 Then
+                dsDataSet.Tables.RemoveAt(i)
+            End If
+        Next
+    End Sub
 End Class

@@ -20,7 +20,7 @@ Public Class clsWMapping
 		Dim iPos As Integer = 0
 		iPos = InStr(InputString, "'")
 		Do Until iPos = 0
-			InputString = Left(InputString, iPos) & Mid(InputString, iPos)
+			InputString = Strings.Left(InputString, iPos) & Mid(InputString, iPos)
 			iPos = InStr(iPos + 2, InputString, "'")
 		Loop
 		Return InputString

@@ -15,7 +15,7 @@ Partial Public Class W_AssociatedGoodwill
     ''' <summary>
     ''' Rebuilds the result grid each time the progress page is entered from the previous step.
     ''' </summary>
-    Private Sub WizardProgress_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub WizardProgress_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardProgress.ShowFromNext
         Try
             pclsWProcessOBTB.gf_WizardAcqInitialize(dgResult, cboEntity, Nothing, Nothing, 0, "", "")
 
@@ -37,11 +37,11 @@ Partial Public Class W_AssociatedGoodwill
     ''' <summary>
     ''' Going back from progress returns to the account page and flags the wizard as cancelled.
     ''' </summary>
-    Private Sub WizardProgress_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardProgress_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromBack
         WizardStep0.NextTo(WizardCOA)
         WizardStep0.IsCancel = True
     End Sub
-    Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
 
         Try
             ' Without the GrpRestructuring process right the page stays open and nothing is

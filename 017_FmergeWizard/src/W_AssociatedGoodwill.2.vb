@@ -37,7 +37,7 @@ Partial Public Class W_AssociatedGoodwill
         End With
     End Sub
 
-    Private Sub cboEntity_DataCompleteBinding(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboEntity_DataCompleteBinding(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboEntity.DataCompleteBinding
         With cboEntity.frmLookUpDGV.dgvLookUp
             .Columns("Fin_Entity_Main_Code").Visible = False
             .Columns("RowNo").Visible = False
@@ -77,12 +77,12 @@ Partial Public Class W_AssociatedGoodwill
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
     End Sub
 
-    Private Sub cboEntity_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cboEntity_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboEntity.TextChanged
         ' Any edit to the entity text blanks the group selection.
         cboGroup.Text = ""
     End Sub
 
-    Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboEntity.Validating
         ' The rates are read for whatever period is in cboPeriod at this moment. Choosing the
         ' entity before the period loads rates for the earlier period.
         gf_RetrieveCurrency(cboEntity, numClosingRate, numClosingCode, numClosingDesc, cboPeriod, "Average")
@@ -147,7 +147,7 @@ Partial Public Class W_AssociatedGoodwill
                 Next
         End Select
     End Sub
-    Private Sub dgAcquisitionII_CellBeginEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub dgAcquisitionII_CellBeginEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgAcquisitionII.CellBeginEdit
         Try
             ' Editing needs a selected cell, and the lookup is set up for that cell's column with
             ' the entity and group. With no selection the edit is cancelled.
@@ -161,7 +161,7 @@ Partial Public Class W_AssociatedGoodwill
             MsgBox(ex.Message)
         End Try
     End Sub
-    Private Sub dgAcquisitionII_CellEndEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgAcquisitionII_CellEndEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgAcquisitionII.CellEndEdit
         If dgAcquisitionII.SelectedCells.Count > 0 Then
             ' The cell's error is cleared first. Account description and type are then refreshed
             ' before the grid is recalculated, so the calculation sees the updated account data.
@@ -172,7 +172,7 @@ Partial Public Class W_AssociatedGoodwill
         End If
     End Sub
 
-    Private Sub dgAcquisitionII_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgAcquisitionII_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgAcquisitionII.CellLeave
         ' Leaving a cell runs the same refresh and recalculation, even when nothing was edited.
         dgAcquisitionII_CellEndEdit(sender, e)
     End Sub

@@ -194,7 +194,7 @@ Partial Public Class W_AssociatedGoodwill
         WizardStep0.IsCancel = True
     End Sub
 
-    Private Sub WizardAcquisitionI_ShowFromNext(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub WizardAcquisitionI_ShowFromNext(ByVal sender As Object, ByVal e As EventArgs) Handles WizardAcquisitionI.ShowFromNext
         Try
             ' The label wording depends on the form's Name. An instance named
             ' W_AssociatedGoodwill_PMAcq shows the piecemeal acquisition text.
@@ -218,7 +218,7 @@ Partial Public Class W_AssociatedGoodwill
     End Sub
 
 
-    Private Sub WizardAcquisitionI_CloseFromNext(ByVal sender As Object, ByVal e As PageEventArgs)
+    Private Sub WizardAcquisitionI_CloseFromNext(ByVal sender As Object, ByVal e As PageEventArgs) Handles WizardAcquisitionI.CloseFromNext
         Try
             Dim vintcnt As Integer
             Dim vintCheck As Integer
@@ -247,12 +247,12 @@ Partial Public Class W_AssociatedGoodwill
     End Sub
 
 
-    Private Sub WizardAcquisitionI_CloseFromBack(ByVal sender As Object, ByVal e As PageEventArgs)
+    Private Sub WizardAcquisitionI_CloseFromBack(ByVal sender As Object, ByVal e As PageEventArgs) Handles WizardAcquisitionI.CloseFromBack
         WizardStep0.NextTo(WizardShareIssue)
         WizardStep0.IsCancel = True
     End Sub
 
-    Private Sub WizardAcquisitionII_ShowFromNext(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub WizardAcquisitionII_ShowFromNext(ByVal sender As Object, ByVal e As EventArgs) Handles WizardAcquisitionII.ShowFromNext
         Try
             ' The picker only carries the trial balance date into gf_WizardAssInitialize and is
             ' disposed once that call returns.
@@ -347,12 +347,12 @@ Partial Public Class W_AssociatedGoodwill
         End Try
     End Sub
 
-    Private Sub WizardAcquisitionII_CloseFromBack(ByVal sender As Object, ByVal e As PageEventArgs)
+    Private Sub WizardAcquisitionII_CloseFromBack(ByVal sender As Object, ByVal e As PageEventArgs) Handles WizardAcquisitionII.CloseFromBack
         WizardStep0.NextTo(WizardAcquisitionI)
         WizardStep0.IsCancel = True
     End Sub
 
-    Private Sub WizardAcquisitionII_CloseFromNext(ByVal sender As Object, ByVal e As PageEventArgs)
+    Private Sub WizardAcquisitionII_CloseFromNext(ByVal sender As Object, ByVal e As PageEventArgs) Handles WizardAcquisitionII.CloseFromNext
         Try
             ' At least one detail row must exist for the chosen trial balance before accounts can
             ' be picked.
@@ -370,13 +370,13 @@ Partial Public Class W_AssociatedGoodwill
     End Sub
 
 
-    Private Sub WizardCOA_CloseFromBack(ByVal sender As Object, ByVal e As PageEventArgs)
+    Private Sub WizardCOA_CloseFromBack(ByVal sender As Object, ByVal e As PageEventArgs) Handles WizardCOA.CloseFromBack
         WizardStep0.NextTo(WizardAcquisitionII)
         WizardStep0.IsCancel = True
 
     End Sub
 
-    Private Sub WizardCOA_CloseFromNext(ByVal sender As Object, ByVal e As PageEventArgs)
+    Private Sub WizardCOA_CloseFromNext(ByVal sender As Object, ByVal e As PageEventArgs) Handles WizardCOA.CloseFromNext
         Try
             ' Both accounts are required and checked in order: goodwill first, then investment.
             ' Each uses the same message.

@@ -43,7 +43,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     End Sub
 #End Region
 
-    Private Sub cboGroup_DataCompleteBinding(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboGroup_DataCompleteBinding(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboGroup.DataCompleteBinding
         With cboGroup.frmLookUpDGV.dgvLookUp
             .Columns("Imediate_Holding_Company_Code").Visible = False
             .Columns("Fin_Entity_Main_Code").Visible = False
@@ -66,7 +66,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ''' their own column names, and any other value is treated as a period lookup with FiscalPeriod
     ''' and RowNo.
     ''' </summary>
-    Private Sub cboPeriod_DataCompleteBinding(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboPeriod_DataCompleteBinding(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboPeriod.DataCompleteBinding
         With cboPeriod.frmLookUpDGV.dgvLookUp
 
             If pclsWMinorityInterestForexExchangeReserve.pgTransactionYearType = "Year" Then
@@ -87,7 +87,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
         End With
     End Sub
 
-    Private Sub cboPeriod_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub cboPeriod_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
         ' The date follows the end date of the chosen period. Fin_Period_Code must convert to an
         ' integer, or CInt throws.
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(CInt(cboPeriod.Text("Fin_Period_Code")), "EndDate")
@@ -128,7 +128,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ''' row, so unticking a row removes its amounts. Cost and share cells on ticked rows must hold
     ''' numbers, or CDbl throws.
     ''' </summary>
-    Private Sub dgInvestment_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgInvestment_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgInvestment.CellValidated
         Select Case e.ColumnIndex
             Case 10
                 numCost.Text = 0
@@ -151,7 +151,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ''' <summary>
     ''' Column 5 is the select flag. The total is rebuilt over every ticked row on each change.
     ''' </summary>
-    Private Sub dgShareholding_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgShareholding_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgShareholding.CellValidated
         Select Case e.ColumnIndex
             Case 5
                 numShareholding.Text = 0
@@ -305,7 +305,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     Private Sub numCost_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles numCost.Validated
         numCost.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(numCost.Text), False)
     End Sub
-    Private Sub numInvestmentCost_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub numInvestmentCost_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles numInvestmentCost.Validated
         numInvestmentCost.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(numInvestmentCost.Text), False)
     End Sub
     Private Sub numSharePurchase_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles numSharePurchase.Validated

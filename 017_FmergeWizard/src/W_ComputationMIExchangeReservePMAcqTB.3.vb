@@ -41,7 +41,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     Friend WithEvents WizardAcquisitionI As DrateTix.UI.Wizard.WizardPage
     Friend WithEvents dgAcquisitionI As DrateTix.FMerge_DataGridViewEntry
 
-    Private Sub numShareholding_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub numShareholding_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles numShareholding.Validated
         ' The text goes through IsDBNumberNull and is written back as a formatted number. The
         ' later check on this box therefore reads a normalised value.
         numShareholding.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(numShareholding.Text), False)
@@ -54,7 +54,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ' Procedure:    WhizardSubsi_CloseFromBack
     ' Description:  Close from Back button
     '-----------------------------------------------------------------------------------------------------------------------------------------
-    Private Sub WizardSubsi_CloseFromBack(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardSubsi_CloseFromBack(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardSubsi.CloseFromBack
         ' Only the Back step to the intro page sets IsCancel to False. Every other page move in
         ' this wizard sets it to True.
         WizardStep0.NextTo(Me.WizardIntro)
@@ -64,7 +64,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ' Procedure:    WizardSubsi_CloseFromNext
     ' Description:  Close from Next button
     '-----------------------------------------------------------------------------------------------------------------------------------------
-    Private Sub WizardSubsi_CloseFromNext(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardSubsi_CloseFromNext(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardSubsi.CloseFromNext
         ' Clears every error icon on the form, not only those belonging to this page.
         ErrorProvider.Clear()
         ' The checks run in order and stop at the first failure, so only one error shows at a
@@ -94,7 +94,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ' Procedure:    WizardInvestment_CloseFromBack
     ' Description:  Close from Back button
     '-----------------------------------------------------------------------------------------------------------------------------------------
-    Private Sub WizardInvestment_CloseFromBack(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardInvestment_CloseFromBack(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardInvestment.CloseFromBack
         WizardStep0.NextTo(Me.WizardSubsi)
         WizardStep0.IsCancel = True
     End Sub
@@ -102,7 +102,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ' Procedure:    WizardInvestment_ShowFromNext
     ' Description:  Show from Next button
     '-----------------------------------------------------------------------------------------------------------------------------------------
-    Private Sub WizardInvestment_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub WizardInvestment_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardInvestment.ShowFromNext
         Try
             ' If the grid already has rows, for example after going Back and then Next again, they
             ' are kept rather than reloaded.
@@ -116,7 +116,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ' Procedure:    WizardInvestment_CloseFromNext
     ' Description:  Close from Next button
     '-----------------------------------------------------------------------------------------------------------------------------------------
-    Private Sub WizardInvestment_CloseFromNext(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardInvestment_CloseFromNext(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardInvestment.CloseFromNext
 
         Try
             ' Number of shares purchased must be non-zero. Only a value of zero is rejected here.
@@ -140,7 +140,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ' Procedure:    WizardShareIssue_showFromNext
     ' Description:  Show from Next button
     '-----------------------------------------------------------------------------------------------------------------------------------------
-    Private Sub WizardShareIssue_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub WizardShareIssue_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardShareIssue.ShowFromNext
         Try
             ' If the grid already has rows, the entered shareholding lines are kept when the page
             ' is shown again.
@@ -153,7 +153,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ' Procedure:    WizardShareIssue_CloseFromNext
     ' Description:  Close from Next button
     '-----------------------------------------------------------------------------------------------------------------------------------------
-    Private Sub WizardShareIssue_CloseFromNext(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardShareIssue_CloseFromNext(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardShareIssue.CloseFromNext
 
         Try
             ' Total shares issued must be positive. Zero and negative values are both rejected.
@@ -174,7 +174,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ' Procedure:    WizardShareIssue_CloseFromBack
     ' Description:  Close from Back button
     '-----------------------------------------------------------------------------------------------------------------------------------------
-    Private Sub WizardShareIssue_CloseFromBack(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardShareIssue_CloseFromBack(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardShareIssue.CloseFromBack
         WizardStep0.NextTo(Me.WizardInvestment)
         WizardStep0.IsCancel = True
     End Sub
@@ -186,7 +186,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ' Procedure:    WizardAcquisitionI_ShowFromNext
     ' Description:  Show from Next button
     '-----------------------------------------------------------------------------------------------------------------------------------------
-    Private Sub WizardAcquisitionI_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub WizardAcquisitionI_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardAcquisitionI.ShowFromNext
         Try
             ' If the grid already has rows, the ticks and entries made earlier are kept. A reload
             ' would clear the selection that the Next check depends on.
@@ -202,7 +202,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ' Procedure:    WizardAcquisitionI_CloseFromNext
     ' Description:  Close from Next button
     '-----------------------------------------------------------------------------------------------------------------------------------------
-    Private Sub WizardAcquisitionI_CloseFromNext(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardAcquisitionI_CloseFromNext(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionI.CloseFromNext
         Dim intcnt As Integer
         Dim blnNoError As Boolean
         Try
@@ -239,7 +239,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ' Procedure:    WizardAcquisitionI_CloseFromBack
     ' Description:  Close from Back button
     '-----------------------------------------------------------------------------------------------------------------------------------------
-    Private Sub WizardAcquisitionI_CloseFromBack(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardAcquisitionI_CloseFromBack(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionI.CloseFromBack
         WizardStep0.NextTo(Me.WizardShareIssue)
         WizardStep0.IsCancel = True
     End Sub

@@ -24,7 +24,7 @@ Partial Public Class W_ComputationMinorityInterestPL
 
             ' Initialises the group and period lookups and fills the period label. The second call
             ' below reuses the same routine for the entity and the two account lookups.
-            pclsWComputationMinorityInterestPL.gf_IntializeForm(cboGroup, , cboPeriod, , lblPeriod)
+            pclsWComputationMinorityInterestPL.gf_IntializeForm(cboGroup, Nothing, cboPeriod, Nothing, lblPeriod)
             pclsWComputationMinorityInterestPL.gf_IntializeForm(cboEntity, cboIncomeStatement, cboBalanceSheet)
 
             pclsJournal.gf_RetrieveRecord(dtpDate)
@@ -81,7 +81,7 @@ Partial Public Class W_ComputationMinorityInterestPL
             .Columns("Description").Width = 105
         End With
     End Sub
-    Private Sub cboEntity_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboEntity_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboEntity.DataCompleteBinding
         With cboEntity.frmLookUpDGV.dgvLookUp
             .Columns("Fin_Entity_Main_Code").Visible = False
             .Columns("RowNo").Visible = False
@@ -117,14 +117,14 @@ Partial Public Class W_ComputationMinorityInterestPL
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(CInt(cboPeriod.Text("Fin_Period_Code")), "EndDate")
     End Sub
 
-    Private Sub cboEntity_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboEntity_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboEntity.TextChanged
         ' Clears the group whenever the entity text changes, so a group chosen for a previous
         ' entity is not carried over.
         cboGroup.Text = ""
 
     End Sub
 
-    Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboEntity.Validating
         ' Both rate sets take the entity's average rate for the currently selected period.
         ' Changing the period afterwards does not refresh them here, so the period should be
         ' chosen first.

@@ -78,7 +78,7 @@ Partial Public Class W_ComputationMinorityInterestPL
 #End Region
 
 #Region "Page X - PiecemealAcquisition"
-    Private Sub dgAcquisitionII_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub dgAcquisitionII_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgAcquisitionII.CellBeginEdit
 
         Try
             If dgAcquisitionII.SelectedCells.Count > 0 Then
@@ -96,7 +96,7 @@ Partial Public Class W_ComputationMinorityInterestPL
     End Sub
 
 
-    Private Sub dgAcquisitionII_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgAcquisitionII_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgAcquisitionII.CellEndEdit
         If dgAcquisitionII.SelectedCells.Count > 0 Then
             dgAcquisitionII.SelectedCells(0).ErrorText = ""
             Call pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
@@ -106,7 +106,7 @@ Partial Public Class W_ComputationMinorityInterestPL
         End If
     End Sub
 
-    Private Sub dgAcquisitionII_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgAcquisitionII_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgAcquisitionII.CellLeave
         ' Reusing the end-edit logic refreshes descriptions, account types and grid totals
         ' whenever focus leaves a cell, even when nothing was edited.
         Call dgAcquisitionII_CellEndEdit(sender, e)
@@ -369,7 +369,7 @@ Partial Public Class W_ComputationMinorityInterestPL
 #End Region
 
 #Region "PageAcquisitionI"
-    Private Sub WizardAcquisitionI_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub WizardAcquisitionI_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardAcquisitionI.ShowFromNext
         Try
             If Me.Name = "W_ComputationMinorityInterestPL" Then
 

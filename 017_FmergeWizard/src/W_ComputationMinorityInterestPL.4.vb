@@ -15,7 +15,7 @@ Partial Public Class W_ComputationMinorityInterestPL
     ''' Allows leaving the page only when exactly one row is ticked. A second tick or no tick at all
     ''' shows the same error, and the wizard stays on this page.
     ''' </summary>
-    Private Sub WizardAcquisitionI_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardAcquisitionI_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionI.CloseFromNext
         Try
             Dim bRecord As Boolean = False
             For intI As Integer = 0 To dgAcquisitionI.RowCount - 1
@@ -59,7 +59,7 @@ Partial Public Class W_ComputationMinorityInterestPL
     ''' <summary>
     ''' Back navigation is explicit. Each page names the page before it, here WizardShareIssue.
     ''' </summary>
-    Private Sub WizardAcquisitionI_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardAcquisitionI_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionI.CloseFromBack
         WizardStep0.NextTo(WizardShareIssue)
         WizardStep0.IsCancel = True
     End Sub
@@ -68,7 +68,7 @@ Partial Public Class W_ComputationMinorityInterestPL
     ''' Takes the first ticked row in dgAcquisitionI. Exit For is enough because
     ''' WizardAcquisitionI_CloseFromNext allows only one ticked row.
     ''' </summary>
-    Private Sub WizardAcquisitionII_ShowFromNext(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub WizardAcquisitionII_ShowFromNext(ByVal sender As Object, ByVal e As EventArgs) Handles WizardAcquisitionII.ShowFromNext
         Try
             If Me.Name = "W_ComputationMinorityInterestPL" Then
                 Label32.Text = "Details of piecemeal acquisition trial balance"
@@ -176,12 +176,12 @@ Partial Public Class W_ComputationMinorityInterestPL
         End Try
     End Sub
 
-    Private Sub WizardAcquisitionII_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardAcquisitionII_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionII.CloseFromBack
         WizardStep0.NextTo(WizardAcquisitionI)
         WizardStep0.IsCancel = True
     End Sub
 
-    Private Sub WizardAcquisitionII_CloseFromNext(ByVal sender As Object, e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardAcquisitionII_CloseFromNext(ByVal sender As Object, e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionII.CloseFromNext
         Try
             If dgAcquisitionII.RowCount = 0 Then
                 ErrorProvider.SetError(dgAcquisitionII, resourcesError.GetString("W_AcquisitionGoodWillTB"))
@@ -286,7 +286,7 @@ Partial Public Class W_ComputationMinorityInterestPL
         End Try
     End Sub
 
-    Private Sub WizardCOA_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardCOA_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardCOA.CloseFromBack
         WizardStep0.NextTo(WizardTrialBalance)
         WizardStep0.IsCancel = True
     End Sub
@@ -295,7 +295,7 @@ Partial Public Class W_ComputationMinorityInterestPL
     ''' Both accounts are required. The income statement account is checked first, so only one error
     ''' shows at a time.
     ''' </summary>
-    Private Sub WizardCOA_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardCOA_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardCOA.CloseFromNext
         Try
             If cboIncomeStatement.Text = "" Then
                 ErrorProvider.SetError(cboIncomeStatement, resourcesError.GetString("NoLevelFourCOA"))
@@ -317,7 +317,7 @@ Partial Public Class W_ComputationMinorityInterestPL
     ''' then fills it from the acquisition and trial balance grids, the chosen accounts and the
     ''' share figures, and writes the totals to the debit and credit boxes.
     ''' </summary>
-    Private Sub WizardProgress_ShowFromNext(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub WizardProgress_ShowFromNext(ByVal sender As Object, ByVal e As EventArgs) Handles WizardProgress.ShowFromNext
         Try
             pclsWProcessOBTB.gf_WizardAcqInitialize(dgResult, cboEntity, Nothing, Nothing, Nothing, "", "")
             dgResult.Enabled = False
@@ -331,7 +331,7 @@ Partial Public Class W_ComputationMinorityInterestPL
         End Try
     End Sub
 
-    Private Sub WizardProgress_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardProgress_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromBack
         WizardStep0.NextTo(WizardCOA)
         WizardStep0.IsCancel = True
     End Sub

@@ -72,7 +72,7 @@ Public Class W_DeleteMonthlyAssociateTB
                 If clsData.gf_ValidateAllowDeleteForm("ImportAssoTB", clsData.UserGroupId) = False Then Exit Sub
 
                 'Validate the textbox with Look Up Value only
-                If pclsWProcessAssociateTB.gf_Validate(Me.ErrorProvider, , Me.cboEntity, , "DeletePreAcq") = False Then Exit Sub
+                If pclsWProcessAssociateTB.gf_Validate(Me.ErrorProvider, Nothing, Me.cboEntity, Nothing, "DeletePreAcq", Nothing) = False Then Exit Sub
 
                 'Load the available year
                 If pclsWProcessAssociateTB.gf_RetrieveAvailableMonthlyPreAcq(Me.dgvPreAcqList, Me.cboEntity) = True Then

@@ -33,7 +33,7 @@ Partial Public Class W_MinorityInterestForexExchangeReserve
             ' The two calls fill different optional slots: the first sets up group and period with
             ' the period label, the second sets up entity with the minority interest and exchange
             ' reserve boxes.
-            .gf_IntializeForm(cboGroup, , cboPeriod, , lblPeriod)
+            .gf_IntializeForm(cboGroup, Nothing, cboPeriod, Nothing, lblPeriod)
             .gf_IntializeForm(cboEntity, cboMinorityInterest, cboExchangeReserve)
         End With
         With pclsJournal

@@ -98,11 +98,11 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
 
 #Region " Goodwill Option "
 
-    Private Sub rbtnGoodwillConsolidation_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rbtnGoodwillConsolidation_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbtnGoodwillConsolidation.CheckedChanged
         rbtnObj_CheckedChanged(rbtnGoodwillConsolidation)
     End Sub
 
-    Private Sub rbtnAmountTransferEquity_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rbtnAmountTransferEquity_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbtnAmountTransferEquity.CheckedChanged
         rbtnObj_CheckedChanged(rbtnAmountTransferEquity)
     End Sub
 
@@ -139,7 +139,7 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
 #End Region
 
 #Region " Check box "
-    Private Sub chkCostCheck_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkCostCheck_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkCostCheck.CheckedChanged
         numCost.Text = 0
         numInvestmentCost.Text = 0
         numNoofshareP.Text = 0
@@ -165,7 +165,7 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
     ''' <summary>
     ''' This works like chkCostCheck, but for the share issue grid and its single total.
     ''' </summary>
-    Private Sub chkShareCheck_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkShareCheck_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkShareCheck.CheckedChanged
         numShareholding.Text = 0
         If chkShareCheck.Checked = True Then
             For i As Integer = 0 To dgShareholding.RowCount - 1
@@ -181,7 +181,7 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
         End If
     End Sub
 
-    Private Sub chkEnable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkEnable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkEnable.CheckedChanged
         If chkEnable.Checked = True Then
             txtGoodwillEquityMI.Enabled = True
         Else
@@ -207,7 +207,7 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
 
 #Region "   Validation   "
 
-    Private Sub numCost_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub numCost_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles numCost.Validated
         ' Each numeric box is passed through IsDBNumberNull before it is formatted, so the box
         ' holds a formatted number after it is validated.
         numCost.Text = FormatNumber(IsDBNumberNull(numCost.Text), False)
@@ -221,7 +221,7 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
     Private Sub numShareholding_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles numShareholding.Validated
         numShareholding.Text = FormatNumber(IsDBNumberNull(numShareholding.Text), False)
     End Sub
-    Private Sub txtGoodwillEquityMI_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtGoodwillEquityMI_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtGoodwillEquityMI.Validated
         txtGoodwillEquityMI.Text = FormatNumber(IsDBNumberNull(txtGoodwillEquityMI.Text), False)
     End Sub
 

@@ -5,9 +5,9 @@ Partial Public Class W_PiecemealAssociatedDisposal
 
     Private Sub W_PiecemealAssociatedDisposal_Load(sender As Object, e As EventArgs)
 
-        Call pclsWPiecemealAssociatedDisposal.gf_IntializeForm(cboGroup, , cboPeriod, , lblPeriod)
+        Call pclsWPiecemealAssociatedDisposal.gf_IntializeForm(cboGroup, Nothing, cboPeriod, Nothing, lblPeriod)
         Call pclsWPiecemealAssociatedDisposal.gf_IntializeForm(cboEntity, cboGain)
-        Call pclsWDisposalGainLoss.gf_IntializeForm(, cboGoodwill, cboReserve, , cboOtherGoodwill)
+        Call pclsWDisposalGainLoss.gf_IntializeForm(Nothing, cboGoodwill, cboReserve, Nothing, cboOtherGoodwill, Nothing)
 
         Call pclsJournal.gf_RetrieveRecord(dtpDate)
 

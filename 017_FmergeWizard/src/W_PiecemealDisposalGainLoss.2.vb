@@ -44,7 +44,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
         dgv = Nothing
     End Sub
 
-    Private Sub cboEntity_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboEntity_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboEntity.DataCompleteBinding
         Dim dgv As DataGridView = cboEntity.frmLookUpDGV.dgvLookUp
 
         dgv.Columns("Fin_Entity_Main_Code").Visible = False
@@ -84,12 +84,12 @@ Partial Public Class W_PiecemealDisposalGainLoss
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(CInt(cboPeriod.Text("Fin_Period_Code")), "EndDate")
     End Sub
 
-    Private Sub cboEntity_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboEntity_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboEntity.TextChanged
         ' Any change to the entity text clears the group selection.
         cboGroup.Text = ""
     End Sub
 
-    Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboEntity.Validating
         ' The acquisition and disposal rate boxes are filled from the same entity and period, so
         ' they start with the same closing and average rates. Each pair differs only in the rate
         ' type requested.

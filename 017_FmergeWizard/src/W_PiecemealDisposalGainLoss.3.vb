@@ -73,7 +73,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
         numInvestmentCost.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(numInvestmentCost.Text), False)
     End Sub
 
-    Private Sub numSharePurchase_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub numSharePurchase_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles numSharePurchase.Validated
         numSharePurchase.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(numSharePurchase.Text), False)
     End Sub
 

@@ -81,7 +81,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
     ''' The disposal grid is loaded only on the first visit. Coming back from a later page keeps the
     ''' rows and whatever the user ticked.
     ''' </summary>
-    Private Sub WizardDisposalI_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub WizardDisposalI_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardDisposalI.ShowFromNext
         Try
 
             If dgDisposalI.RowCount > 0 Then
@@ -98,7 +98,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
     ''' The proceeds box may never be blank. A zero amount is accepted only when chkDisposalProceed
     ''' is ticked.
     ''' </summary>
-    Private Sub WizardDisposalI_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardDisposalI_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardDisposalI.CloseFromNext
 
         Try
 
@@ -160,7 +160,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
     ''' Back is routed to the previous step by name, following the same chain that NextTo builds
     ''' going forward.
     ''' </summary>
-    Private Sub WizardDisposalI_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardDisposalI_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardDisposalI.CloseFromBack
         WizardStep0.NextTo(WizardAcquisitionII)
         WizardStep0.IsCancel = True
     End Sub
@@ -170,7 +170,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
     ''' previous page allows. If no row is ticked, the temporary picker keeps its default date and
     ''' the type stays "".
     ''' </summary>
-    Private Sub WizardDisposalII_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub WizardDisposalII_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardDisposalII.ShowFromNext
         Try
 
             Dim dtDateTimePicker As New DateTimePicker
@@ -207,12 +207,12 @@ Partial Public Class W_PiecemealDisposalGainLoss
 
     End Sub
 
-    Private Sub WizardDisposalII_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardDisposalII_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardDisposalII.CloseFromBack
         WizardStep0.NextTo(WizardDisposalI)
         WizardStep0.IsCancel = True
     End Sub
 
-    Private Sub WizardDisposalII_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardDisposalII_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardDisposalII.CloseFromNext
         Try
 
             'Check count of DataGrid 
@@ -265,7 +265,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
     ''' Both panels are hidden first, so switching the method after going back does not leave the
     ''' other panel showing.
     ''' </summary>
-    Private Sub WizardCOA_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub WizardCOA_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardCOA.ShowFromNext
         pnlEquity.Visible = False
         pnlGainLoss.Visible = False
 
@@ -275,7 +275,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
 
     End Sub
 
-    Private Sub WizardCOA_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardCOA_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardCOA.CloseFromBack
         WizardStep0.NextTo(WizardMethod)
         WizardStep0.IsCancel = True
     End Sub
@@ -285,7 +285,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
     ''' is required only when an impairment amount above zero is entered. The investment account is
     ''' likewise required only when a remeasurement amount above zero is entered.
     ''' </summary>
-    Private Sub WizardCOA_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardCOA_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardCOA.CloseFromNext
         Try
             ErrorProvider.Clear()
 
@@ -325,7 +325,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
     ''' The result grid is re-initialised on every visit, so going back, changing input and
     ''' returning rebuilds the journal from the current values.
     ''' </summary>
-    Private Sub WizardProgress_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub WizardProgress_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardProgress.ShowFromNext
         Try
 
             pclsWProcessOBTB.gf_WizardAcqInitialize(dgResult, cboEntity, Nothing, Nothing, 0, "", "")
@@ -366,7 +366,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
         End Try
     End Sub
 
-    Private Sub WizardProgress_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardProgress_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromBack
         WizardStep0.NextTo(WizardCOA)
         WizardStep0.IsCancel = True
     End Sub

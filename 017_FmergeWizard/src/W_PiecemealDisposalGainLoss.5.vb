@@ -9,7 +9,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
     ''' earlier journals, saves the four goodwill sets, commits, writes the audit entry and then
     ''' hands the results to journal entry.
     ''' </summary>
-    Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs)
+    Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
         Try
             'Secuity validation
             If FMergeBusiness.clsData.gf_ValidateAllowProcessForm("GrpRestructuring", FMergeBusiness.clsData.UserGroupId) = False Then

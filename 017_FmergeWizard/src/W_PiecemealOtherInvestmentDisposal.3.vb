@@ -219,7 +219,7 @@ Partial Public Class W_PiecemealOtherInvestmentDisposal
 #Region "Acquisition"
 
 
-    Private Sub dgAcquisitionII_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub dgAcquisitionII_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgAcquisitionII.CellBeginEdit
         Try
             ' Works on the first selected cell's column. With no cell selected, the edit is
             ' cancelled.
@@ -234,7 +234,7 @@ Partial Public Class W_PiecemealOtherInvestmentDisposal
         End Try
     End Sub
 
-    Private Sub dgAcquisitionII_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgAcquisitionII_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgAcquisitionII.CellEndEdit
         If dgAcquisitionII.SelectedCells.Count > 0 Then
 
 
@@ -253,7 +253,7 @@ Partial Public Class W_PiecemealOtherInvestmentDisposal
     End Sub
 
 
-    Private Sub dgAcquisitionII_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgAcquisitionII_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgAcquisitionII.CellLeave
         ' Leaving a cell runs the same validation and re-sum as ending an edit, so they also run
         ' when focus moves on without an edit.
         dgAcquisitionII_CellEndEdit(sender, e)

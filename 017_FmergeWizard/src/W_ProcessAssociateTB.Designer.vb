@@ -69,4 +69,11 @@ Partial Class W_ProcessAssociateTB
     Friend WithEvents Label80 As System.Windows.Forms.Label
     Friend WithEvents dgvImportedPreAcq As DrateTix.FMerge_DataGridViewEntry
     Friend WithEvents btnNextImportPreAcq As System.Windows.Forms.Button
+    'The designer's layout of the wizard pages is not in the project: the form comes up empty.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.Name = "W_ProcessAssociateTB"
+        Me.Text = "Import Associates/JV - Equity Trial Balance"
+    End Sub
 End Class

@@ -69,7 +69,7 @@ Partial Public Class W_ProcessDisposalTB
 #End Region
 
 #Region "Entity Info Validation"
-    Private Sub cboEntity_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboEntity_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboEntity.DataCompleteBinding
         With cboEntity.frmLookUpDGV.dgvLookUp
             .Columns("Fin_Entity_Main_Code").Visible = False
             .Columns("RowNo").Visible = False
@@ -77,14 +77,14 @@ Partial Public Class W_ProcessDisposalTB
             .Columns("Description").Width = 105
         End With
     End Sub
-    Private Sub cboEntityInvestInfo_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboEntityInvestInfo_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboEntityInvestInfo.DataCompleteBinding
         With cboEntityInvestInfo.frmLookUpDGV.dgvLookUp
             .Columns("InvestingCompanyCode").Visible = False
             .Columns("RowNo").Visible = False
             .Columns("TrxDate").HeaderText = "Date"
         End With
     End Sub
-    Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboEntity.Validating
         ' The closing rate fills txtCurRate, which becomes the default row rate in the forex grid.
         ' The average rate fills txtPLCurRate, which must be above zero before a new-acquisition
         ' import.
@@ -96,7 +96,7 @@ Partial Public Class W_ProcessDisposalTB
         pclsWProcessOBTB.gf_RetrieveEntityHistoryInfo(cboEntity.Text("Fin_Entity_Main_Code"), cboEntityInvestInfo, True)
 
     End Sub
-    Private Sub cboEntityInvestInfo_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub cboEntityInvestInfo_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboEntityInvestInfo.Validating
 
         ' The journal date is only retrieved once an investment record has been picked.
         If Me.cboEntityInvestInfo.Text <> "" Then
@@ -166,7 +166,7 @@ Partial Public Class W_ProcessDisposalTB
 #End Region
 
 #Region "Buttons Click"
-    Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         If OpenFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
             txtLocation.Text = OpenFileDialog.FileName
         End If

@@ -66,7 +66,7 @@ Partial Public Class W_ProcessDisposalTB
                 lds = New Data.DataSet
                 ' If a COA code fails validation, the error grid replaces the wizard page and the
                 ' error export becomes available. The import is rolled back.
-                If pclsWProcessOBTB.gf_TBValidation(, lExcelDataset, dgvErrorList, lstrEntity, Label19) = False Then
+                If pclsWProcessOBTB.gf_TBValidation(Nothing, lExcelDataset, dgvErrorList, lstrEntity, Label19) = False Then
                     gclsError.gf_ErrorHandler("VerifyCOACode", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
                     WizardInvisible()
                     Me.btnExportExcel.Visible = True
@@ -88,7 +88,7 @@ Partial Public Class W_ProcessDisposalTB
                     Exit Function
                 End If
 
-                pclsWProcessOBTB.gf_TrialBalanceValidationSec(dgvTBForex, lstrEntity, lstrPeriod, , "DISPOSE", False, lds, True)
+                pclsWProcessOBTB.gf_TrialBalanceValidationSec(dgvTBForex, lstrEntity, lstrPeriod, Nothing, "DISPOSE", False, lds, True)
 
                 ' Only rows with a nonzero debit or credit are kept, ordered by COA_Code.
                 lRowCOADisposal = lds.Tables(0).Select("Debit<>0 or Credit<>0", "COA_Code")
@@ -107,8 +107,8 @@ Partial Public Class W_ProcessDisposalTB
                             .Rows(lintCount).Cells(2).Value = lRowCOADisposal(lintCount).Item(3).ToString
                             ' Amounts are rounded to 5 decimals, e.g. 1234.5 becomes "1,234.50000"
                             ' under a culture that groups thousands with commas.
-                            .Rows(lintCount).Cells(3).Value = gf_NumBoxFormatNumber(FormatNumber(IsDBNumberNull(lRowCOADisposal(lintCount).Item(1).ToString), 5, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault))
-                            .Rows(lintCount).Cells(4).Value = gf_NumBoxFormatNumber(FormatNumber(IsDBNumberNull(lRowCOADisposal(lintCount).Item(2).ToString), 5, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault))
+                            .Rows(lintCount).Cells(3).Value = gf_NumBoxFormatNumber(Microsoft.VisualBasic.FormatNumber(IsDBNumberNull(lRowCOADisposal(lintCount).Item(1).ToString), 5, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault))
+                            .Rows(lintCount).Cells(4).Value = gf_NumBoxFormatNumber(Microsoft.VisualBasic.FormatNumber(IsDBNumberNull(lRowCOADisposal(lintCount).Item(2).ToString), 5, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault))
                         End With
                     Next
                 End If
@@ -197,7 +197,7 @@ Partial Public Class W_ProcessDisposalTB
     ''' All panels are reset first, then the checked option decides what is shown. chkImportPreAcq
     ''' is checked only for the delete option.
     ''' </summary>
-    Private Sub rbtnDeletePreAcq_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rbtnDeletePreAcq_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbtnDeletePreAcq.CheckedChanged
         ErrorProvider.Clear()
         pnlEntity.Visible = False
         pnlExchangeDiff.Visible = False

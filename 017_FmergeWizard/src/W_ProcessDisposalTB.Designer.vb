@@ -39,4 +39,11 @@ Partial Class W_ProcessDisposalTB
     Friend WithEvents lblDisposalDate As System.Windows.Forms.Label
     Friend WithEvents btnExportExcel As System.Windows.Forms.Button
 
+    'The designer's layout of the wizard pages is not in the project: the form comes up empty.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.Name = "W_ProcessDisposalTB"
+        Me.Text = "Import Disposal Trial Balance"
+    End Sub
 End Class

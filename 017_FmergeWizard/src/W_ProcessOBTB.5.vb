@@ -344,7 +344,7 @@ Partial Public Class W_ProcessOBTB
         ' audit trail.
         lsPeriod = ""
         lsT12Period = ""
-        gclsExtended.gs_RetrieveFinancialYearNPeriod(lsEntity, lsPeriod, lsT12Period)
+        clsExtended.gs_RetrieveFinancialYearNPeriod(lsEntity, lsPeriod, lsT12Period)
 
         lsConsCode = ""
         lsGroupCode = ""
@@ -362,7 +362,7 @@ Partial Public Class W_ProcessOBTB
 
         ' The audit entry is written inside the transaction, so if it cannot be recorded the whole
         ' import is undone.
-        If gclsExtended.gf_AuditTrialInsert(Name, lsConsCode, lsGroupCode, lsReportCode, "", "", "", "", cboEntity.Text.Trim(), "", "", lsPeriod, lsT12Period, "", "Import", True, txtLocation.Text) = False Then
+        If clsExtended.gf_AuditTrialInsert(Name, lsConsCode, lsGroupCode, lsReportCode, "", "", "", "", cboEntity.Text.Trim(), "", "", lsPeriod, lsT12Period, "", "Import", True, txtLocation.Text) = False Then
             gclsConnection.gf_RollbackTrans()
             gclsError.gf_ErrorHandler("ImportedTBNotBalance", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
             ShowImportTBPage()

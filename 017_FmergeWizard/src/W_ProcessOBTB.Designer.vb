@@ -77,4 +77,11 @@ Partial Class W_ProcessOBTB
     Public WithEvents lblImportTBText As System.Windows.Forms.Label
     Public WithEvents pnlPreAcq As System.Windows.Forms.Panel
     Public WithEvents rbtnAddAcq As System.Windows.Forms.RadioButton
+    'The designer's layout of the wizard pages is not in the project: the form comes up empty.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
+        Me.Name = "W_ProcessOBTB"
+        Me.Text = "Import Opening Balance"
+    End Sub
 End Class

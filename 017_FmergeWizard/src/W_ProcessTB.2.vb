@@ -8,7 +8,7 @@ Partial Public Class W_ProcessTB
         ' loads.
         pclsWProcessTB.gf_IntializeForm(cboGroup, cboEntity, cboPeriod, dgvTBForex, lblPeriod)
 
-        pclsWProcessOBTB.gf_IntializeForm(Nothing, Nothing, dgvTBForexImported)
+        pclsWProcessOBTB.gf_IntializeForm(Nothing, Nothing, dgvTBForexImported, Nothing, Nothing, Nothing)
         dgvTBForexImported.ReadOnly = True
         ' Column 2 absorbs column 5's width before 5, 6 and 7 are hidden. These indexes depend on
         ' the column layout built by gf_IntializeForm just above.

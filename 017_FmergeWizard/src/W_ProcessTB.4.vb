@@ -78,9 +78,9 @@ Partial Public Class W_ProcessTB
                         ' location. The same split appears in btnExportExcel_Click.
                         Select Case sFileType
                             Case "Fingroup.bz"
-                                CType(Me.btnExportExcel, DrateTix.FMerge_Button).Text = "Export to Excel"
+                                Me.btnExportExcel.Text = "Export to Excel"
                             Case Else
-                                CType(Me.btnExportExcel, DrateTix.FMerge_Button).Text = "Update to Excel"
+                                Me.btnExportExcel.Text = "Update to Excel"
                         End Select
 
                         Me.btnExportExcel.Visible = True

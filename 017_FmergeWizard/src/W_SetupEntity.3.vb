@@ -107,6 +107,26 @@ Partial Public Class W_SetupEntity
     End Sub
 
     ''' <summary>
+    ''' Hides every page of the wizard; the caller then shows the one page it moves to.
+    ''' </summary>
+    Private Sub WizardInvisible()
+        grpWelcome.Visible = False
+        grpEntityInfo.Visible = False
+        grpEntityGroup.Visible = False
+        grpEntityIsGroup.Visible = False
+        grpEntityType.Visible = False
+        grpEntityPercentage.Visible = False
+        grpEntityPeriod.Visible = False
+        grpBusinessType.Visible = False
+        grpRegion.Visible = False
+        grpCountry.Visible = False
+        grpPeriod.Visible = False
+        grpDirectIndirect.Visible = False
+        grpProgress.Visible = False
+        grpFinished.Visible = False
+    End Sub
+
+    ''' <summary>
     ''' Rebuilds the three default-choice lists from whatever is ticked in the region, country and
     ''' business grids. It can run again after the user steps back and changes selections.
     ''' </summary>
@@ -273,7 +293,7 @@ Partial Public Class W_SetupEntity
 
     End Sub
 
-    Private Sub txtName_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtName.TextChanged, txtShortName.TextChanged, txtGroupName.TextChanged, txtGroupShortName.TextChanged, txtNoofShare.TextChanged, txtTotalShare.TextChanged, txtEntityAssociateCost.TextChanged, txtIntermediateHolding.TextChanged, txtUltimateHolding.TextChanged, txtImmediateHolding.TextChanged
+    Private Sub txtName_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtName.TextChanged, txtShortName.TextChanged, txtGroupName.TextChanged, txtGroupShortName.TextChanged, txtNoofShare.TextChanged, txtTotalShare.TextChanged, txtEntityAssociateCost.TextChanged, txtIntermediateHolding.TextChanged, txtUltimateHolding.TextChanged, txtImmediateHolding.TextChanged, cboDefaultBusiness.TextChanged, cboDefaultCustAssets.TextChanged, cboDefaultCustLoc.TextChanged
 
         ' Editing any of these fields clears every error icon, so a message from an earlier check
         ' does not stay on screen.
@@ -288,7 +308,7 @@ Partial Public Class W_SetupEntity
 
     End Sub
 
-    Private Sub txtEntityID_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtEntityID_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtEntityID.KeyPress
         With txtEntityID
             Try
 

@@ -747,6 +747,10 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class WorksheetClass
         Inherits Worksheet
 
+        ''' <summary>A sheet of a workbook of its own, as Worksheet's New() gives.</summary>
+        Public Sub New()
+        End Sub
+
         Friend Sub New(ByVal book As Workbook)
             MyBase.New(book)
         End Sub
@@ -945,6 +949,11 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property Locked() As Object
         Public Property Hidden() As Object
         Public Property MergeCells() As Object
+
+        ''' <summary>A cell note; accepted and not kept, like formatting.</summary>
+        Public Function AddComment(Optional ByVal Text As Object = Nothing) As Object
+            Return Nothing
+        End Function
 
         Public ReadOnly Property Font() As Font
             Get

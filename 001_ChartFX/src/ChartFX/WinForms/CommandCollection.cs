@@ -108,7 +108,7 @@ using System.Globalization;
 
 		void Internal.IPersistable.Serialize(bool bStoring, Internal.IPersistBase info)
 		{
-			if ((info.Flags & Internal.PersistFlags.SkipCommands) != 0)
+			if ((info.Flags & Internal.PersFlags.SkipCommands) != 0)
 			{
 				return;
 			}

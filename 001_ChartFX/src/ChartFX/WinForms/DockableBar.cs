@@ -75,7 +75,7 @@ namespace ChartFX.WinForms
 			if (!saving)
 			{
 				m_nNoLayoutCount++;
-				if ((persistence.Flags & Internal.Flags.Loading) != 0)
+				if ((persistence.Flags & Internal.PersFlags.Loading) != 0)
 				{
 					// A stored size of -1 means the bar was auto-sized, so it is not applied.
 					// Applying a size switches auto size off.
@@ -447,7 +447,7 @@ namespace ChartFX.WinForms
 			// Auto size defaults to true. When loading into an auto-sized bar, stale width and
 			// height are reset to -1, so absent values read as "no explicit size".
 			persistence.Serialize("AutoSize", ref m_bAutoSize, true);
-			bool bLoading = (persistence.Flags & Internal.Flags.Loading) != 0;
+			bool bLoading = (persistence.Flags & Internal.PersFlags.Loading) != 0;
 			if (bLoading && !saving && m_bAutoSize)
 				m_nWidth = m_nHeight = -1;
 

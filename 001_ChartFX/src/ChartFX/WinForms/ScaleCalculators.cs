@@ -5,6 +5,7 @@ namespace ChartFX.WinForms
 	internal partial class TickScale
 	{
 		bool IScaleCalculator.HasValues() { return HasData(); }
+		void IScaleCalculator.a(ref double min, ref double max) { AdjustRange(ref min, ref max); }
 		void IScaleCalculator.AdjustStep(double range, ref double step, ref double minorStep) { ComputeStep(range, ref step, ref minorStep); }
 		double IScaleCalculator.a(double value, double offset, double step, ref bool isLabel) { return GetTickValue(value, offset, step, ref isLabel); }
 		double IScaleCalculator.a(double value, double offset, out bool fromData, out bool showLabel, ref double previous) { return GetTickPosition(value, offset, out fromData, out showLabel, ref previous); }
@@ -16,6 +17,7 @@ namespace ChartFX.WinForms
 	internal partial class DateAxisScale
 	{
 		bool IScaleCalculator.HasValues() { return HasData(); }
+		void IScaleCalculator.a(ref double min, ref double max) { ResetRange(ref min, ref max); }
 		void IScaleCalculator.AdjustStep(double range, ref double step, ref double minorStep) { ComputeDateStep(range, ref step, ref minorStep); }
 		double IScaleCalculator.a(double value, double offset, double step, ref bool isLabel) { return ComputeNextDate(value, offset, step, ref isLabel); }
 		double IScaleCalculator.a(double value, double offset, out bool fromData, out bool showLabel, ref double previous) { return ComputeBounds(value, offset, out fromData, out showLabel, ref previous); }

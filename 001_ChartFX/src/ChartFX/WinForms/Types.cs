@@ -204,17 +204,6 @@ namespace ChartFX.WinForms
         Flat = 0,
     }
     [System.Flags]
-    public enum CommandStates
-    {
-        Checked = 0x1,
-        Default = 0x2,
-        Disabled = 0x4,
-        Hidden = 0x8,
-        Selector = 0x10,
-        Modified = 0x20,
-        Pushed = 0x40,
-        Radio = 0x80,
-    }
     public enum ContentLayout
     {
         Center = 0,
@@ -631,10 +620,12 @@ namespace ChartFX.WinForms
         double this[int series, int point] { get; set; }
         double this[int point] { get; set; }
         bool HasData { get; }
+        bool Shared { get; set; }
     }
     public partial interface IScaleCalculator
     {
         bool HasValues();
+        void a(ref double min, ref double max);
         void AdjustStep(double range, ref double step, ref double minorStep);
         double a(double value, double offset, double step, ref bool isLabel);
         double a(double value, double offset, out bool fromData, out bool showLabel, ref double previous);

@@ -282,4 +282,37 @@ namespace ChartFX.WinForms.Internal
 	{
 		void PushCommand(object detachableObject, int index, ICommand cmd, Point screen, CommandEventHandler handler, CommandMenuFlags flags);
 	}
+
+	public partial interface IAmbient
+	{
+		ScaleInfoBase ScaleInfo { get; }
+		AttributesBase GlobalAttributes { get; }
+		void GetSeriesAxes(int series, out AxisX axisX, out AxisY axisY);
+	}
+
+	public partial interface IDataAmbient
+	{
+		void SetData(DataValues data);
+		void DataChanged(DataValues data);
+		void DataSizeChanged(DataValues data);
+		void ResetAxesScale();
+		void AdjustAxesScale();
+		bool FitNewValue(Axis axis, int fromSeries, int toSeries, double value);
+		bool IsSeriesStacked(int series);
+		void RemoveSeriesAttributes(int series);
+		SeriesAttributesCollection GetSeriesAttributes(DataValues data);
+		ILabelCollection GetValuesLegend(DataValues data, bool forceAlloc);
+		void ReadFromDataProvider(IDataProvider provider);
+		void ChangeDataSourceAtDesignTime();
+	}
+
+	public partial interface IEngine3D
+	{
+		bool IsVisible(int x, int y, int z, out Point3D result);
+		void Polygon3D(IGraphicsEx g, Point3D[] points, int count, Brush brush, Pen pen);
+		void DrawLine(IGraphicsEx g, Pen pen, int x1, int y1, int z1, int x2, int y2, int z2);
+		void MoveTo3D(IGraphicsEx g, int x, int y, int z);
+		void LineTo3D(IGraphicsEx g, Pen pen, int x, int y, int z);
+		void Trapezoid(IGraphicsEx g, Point3D from, Point3D to, Brush brush, Pen pen, Brush shadeBrush, Face face, Flag3D flags, int bottomOffset, int topOffset);
+	}
 }

@@ -2,6 +2,7 @@ using System;
 using System.Drawing;
 using System.Resources;
 using System.Windows.Forms;
+using ChartFX.WinForms.Internal;
 
 namespace ChartFX.WinForms
 {
@@ -41,6 +42,11 @@ namespace ChartFX.WinForms
 			T t = a;
 			a = b;
 			b = t;
+		}
+
+		public static void a<T>(ref T a, ref T b)
+		{
+			Swap(ref a, ref b);
 		}
 
 		public static void SwapPoints<T>(ref T a, ref T b)

@@ -683,6 +683,12 @@ namespace ChartFX.WinForms.Internal
         Merge = 0x1000,
         AllowNull = 0x2000,
         AssemblyVersion = 0x4000,
+        Binary = 0x8000,
+        Design = 0x10000,
+        ConfigOnly = 0x20000,
+        SkipCommands = 0x40000,
+        Flags = 0x80000,
+        Loading = Read,
     }
     [System.Flags]
     public enum RandomFlags
@@ -884,8 +890,23 @@ namespace ChartFX.WinForms.Internal
         void OnAdornmentDirty(bool dirtyLayout, bool dirtyTexture);
         void RecalcLayout(bool even);
     }
-    public partial interface IAmbient
+    public partial interface IAmbient : IAmbientDisplay
     {
+        void UpdateScaleInfo(IGraphicsEx gx, bool printing, Rectangle bounds);
+        void PrepareGraphics(IGraphicsEx gx);
+        bool IsSeriesVisible(int series);
+        Color GetDefaultSeriesColor(int index);
+        Color GetPaletteColor(int index);
+        string GetStringFromTable(string key);
+        ICommand GetCommand(CommandId id);
+        void ShowPropertiesDialog(object selection, int page);
+        void AfterUserChange();
+        void ReloadLegendBox();
+        bool DesignMode { get; }
+        bool RightToLeft { get; }
+        bool HasExtensions { get; }
+        IHighlightManager HighlightManager { get; }
+        ILegendItemCollection[] LegendBoxItems { get; }
         CultureInfo Culture { get; }
         void Repaint(RepaintFlags flags);
         void SetFocus();
@@ -925,7 +946,42 @@ namespace ChartFX.WinForms.Internal
     }
     public partial interface ICommand
     {
+        int ID { get; }
+        string Text { get; set; }
+        CommandStyles Style { get; set; }
+        CommandStates State { get; set; }
+        bool Enabled { get; set; }
+        bool Checked { get; set; }
+        int ImageIndex { get; set; }
+        int ParentIndex { get; }
+        int Position { get; }
+        ISubCommandList SubCommands { get; }
+        ICommandCollection Commands { get; }
     }
+    /// <summary>The sub-commands of a command, as indexes of commands in its collection.</summary>
+    public partial interface ISubCommandList : IEnumerable
+    {
+        int Count { get; }
+        int this[int index] { get; }
+        int IndexOf(int command);
+        void Insert(int index, int command);
+        void RemoveAt(int index);
+        int SelectedIndex { get; set; }
+        void SetSelector(int command);
+    }
+    public enum CommandStates
+    {
+        Checked = 0x1,
+        Default = 0x2,
+        Disabled = 0x4,
+        Hidden = 0x8,
+        Selector = 0x10,
+        Modified = 0x20,
+        Pushed = 0x40,
+        Radio = 0x80,
+        DropDown = 0x100,
+    }
+
     public partial interface ICommandCollection
     {
         ICommandPaint Painter { get; set; }
@@ -975,6 +1031,12 @@ namespace ChartFX.WinForms.Internal
     }
     public partial interface IData
     {
+        int Series { get; }
+        int Points { get; }
+        IDataArray X { get; }
+        IDataArray Y { get; }
+        IDataArray YFrom { get; }
+        bool InterpolateHidden { get; }
         ILabelCollection GetValuesLegend(bool forceAlloc);
         int GetPointIndex(int point);
         int GetPointIndexFromOffset(int point);
@@ -996,6 +1058,9 @@ namespace ChartFX.WinForms.Internal
     }
     public partial interface IDataArrayEx : IDataArray
     {
+        void SetSize(int seriesCount, int pointCount, bool allocHidden);
+        void Clear();
+        CompactFormulaHandler CompactFormula { get; set; }
         void ReorderSeries(int[] colorOrder);
         void RemoveSeries(int series);
         IDataEx Data { get; set; }
@@ -1003,7 +1068,9 @@ namespace ChartFX.WinForms.Internal
     }
     public partial interface IDataEx : IData
     {
-        int Points { get; }
+        new int Series { get; set; }
+        void Clear();
+        bool CommitChanges();
         void AdjustSize(IDataArrayEx array, int series, int point);
         void FitNewValue(int fromSeries, int toSeries, bool xValue, double val);
         void RandomIfNeeded(RandomFlags randomFlags);
@@ -1040,6 +1107,9 @@ namespace ChartFX.WinForms.Internal
     }
     public partial interface IDockableBar : IHitTest
     {
+        bool Visible { get; set; }
+        DockArea Dock { get; }
+        int ZOrder { get; }
         bool PaintTest(PaintBar paintBar);
         int BarEvent(BarEvent x, object param);
         object Control { get; }
@@ -1147,6 +1217,7 @@ namespace ChartFX.WinForms.Internal
         int CountNotEmpty { get; }
         int Count { get; }
         bool IsEmpty { get; }
+        Size GetTextExtent(IGraphicsEx g, Font font, bool multiLine, out bool showText);
     }
     public partial interface ILegendBoxItem
     {
