@@ -62,6 +62,8 @@ Partial Public Class W_NTFS_TemplateSetup
                 blnMustInitializeSubTranx = True
                 blnMustInitializeCriteria = True
             End If
+            txtCommentOne.Text = sCommentOne
+            txtCommentTwo.Text = sCommentTwo
             pclsWNTFSTemplateSetup.gf_IntializeSubCategory(dgvCategoryType, dgvSubCategory, dtblSubCategory, blnMustInitializeSubCat)
             pclsWNTFSTemplateSetup.gf_IntializeSubTranx(dgvSection, dgvSubTranx, dtblSubTranx, blnMustInitializeSubTranx)
         Catch ex As Exception
@@ -91,6 +93,56 @@ Partial Public Class W_NTFS_TemplateSetup
         Finally
             Me.Cursor = Cursors.Default
         End Try
+    End Sub
+
+    Private Sub WizardSelection_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardSelection.CloseFromNext
+        ErrorProvider.Clear()
+        WizardSelection.IsValidating = True
+        If Not rbtnDelete.Checked Then Exit Sub
+
+        ' Delete mode stays on this page: every ticked template is removed once the user agrees,
+        ' and the list is reloaded.
+        Dim blnHasCheck As Boolean = False
+        If MsgBox(clsError.resourcesError.GetString("DeleteCommon"), vbYesNo + vbCritical + vbQuestion, "ObreRix") = vbYes Then
+            For intRow As Integer = 0 To dgListReport.RowCount - 1
+                If dgListReport.Rows(intRow).Cells("Select").Value = True Then
+                    blnHasCheck = True
+                    pclsWNTFSTemplateSetup.gf_DeleteRecord(CStr(dgListReport.Rows(intRow).Cells("Fin_Notes_Code").Value), CStr(dgListReport.Rows(intRow).Cells("Notes_Main_Description").Value), Me.Name)
+                End If
+            Next
+            If Not blnHasCheck Then ErrorProvider.SetError(rbtnDelete, clsError.resourcesError.GetString("InvalidDgvBlank"))
+        End If
+        WizardSelection.IsValidating = False
+        If blnHasCheck Then W_NTFS_TemplateSetup_Load(Nothing, Nothing)
+    End Sub
+
+    Private Sub WizardInformation_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardInformation.CloseFromNext
+        ErrorProvider.Clear()
+        ' Template code and name must be unique within the group.
+        WizardInformation.IsValidating = pclsWNTFSTemplateSetup.gf_Validate(dgListReport, txtReportCode, ErrorProvider, txtReportName)
+    End Sub
+
+    Private Sub WizardSubTranx_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardSubTranx.CloseFromNext
+        ' Unticked sub categories or sub transactions that still have cells need the user's
+        ' agreement before the grid drops them.
+        WizardSubTranx.IsValidating = pclsWNTFSTemplateSetup.gf_Validate(ErrorProvider, dgvSubCategory, dgvSubTranx, dtblNotesCell)
+    End Sub
+
+    Private Sub WizardCriteria_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardCriteria.CloseFromNext
+        WizardCriteria.IsValidating = pclsWNTFSTemplateSetup.gf_Validate(dgFormula, dtblExtra, dtblExtraOther, dtblNotesCell, dtblRowOption)
+    End Sub
+
+    Private Sub WizardExtraInfor_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardExtraInfor.CloseFromNext
+        WizardExtraInfor.IsValidating = True
+        sHeader = IsDBStrNull(txtHeader.Text)
+        sCommentOne = IsDBStrNull(txtCommentOne.Text)
+        sCommentTwo = IsDBStrNull(txtCommentTwo.Text)
+        ' Saving needs the setup's process right; without it the wizard stays on this page.
+        If Not pclsWNTFSTemplateSetup.gf_ValidateBatchProcessUserSecurities() OrElse _
+           Not pclsWNTFSTemplateSetup.gf_SaveRecord(txtReportCode, txtReportName, sHeader, sCommentOne, sCommentTwo, dtblSubCategory, dtblSubTranx, _
+                                                    dtblNotesCell, dtblExtra, dtblExtraOther, dtblRowOption, Me.Name) Then
+            WizardExtraInfor.IsValidating = False
+        End If
     End Sub
 
     Private Sub dgFormula_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgFormula.CellBeginEdit

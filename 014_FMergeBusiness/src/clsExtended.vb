@@ -2009,6 +2009,13 @@ Public Class clsExtended
 
     End Sub
 
+    ''' <summary>
+    ''' Whether a form of this name is open in the program.
+    ''' </summary>
+    Public Shared Function IsFormOpen(ByVal sFormName As String) As Boolean
+        Return Application.OpenForms(sFormName) IsNot Nothing
+    End Function
+
     ''' ************************************************************************************************
     ''' <summary>
     ''' Usage : Insert Record into audit trial table

@@ -6,6 +6,17 @@ Imports System.Windows.Forms.DataGridView
 Partial Public Class M_AdvInterco_Elimination_Setup
     Inherits bsForm
 
+    ' Off and on for the dirty and click-state fields below: False is the clean, idle state.
+    Enum IntegrityFlag
+        [False] = 0
+        [True] = 1
+    End Enum
+
+    ' No pending delete change on the current record.
+    Enum DeleteMode
+        UnChange = 0
+    End Enum
+
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 

@@ -665,7 +665,7 @@ Public Class Trx_Compare_COA_Batch
         pclsTrxCompareCOABatch.gf_IntializeForm(cboVersion, cboBatch)
         dgvDetails.Visible = True
         With pclsTrxCompareBatchCommon
-            .gf_dgvInitialize(dgvDetails, , Me.Name)
+            .gf_dgvInitialize(dgvDetails, 0, Me.Name)
         End With
 
         rdnImport.Checked = True

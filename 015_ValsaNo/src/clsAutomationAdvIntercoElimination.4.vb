@@ -218,7 +218,7 @@ Partial Public Class clsAutomationAdvIntercoElimination
     ''' or, for InvalidPercentage, used as a resource key. sControlDesc is only used by the two
     ''' range-code messages.
     ''' </summary>
-    Public Sub ps_ImportAdvIntercoEliminationExcelValidation_Error(ByRef tblErrorLog As DataTable, ByRef sColumnIndex As String, ByRef sRowCode As String, ByRef iErrorType As String, ByRef sErrorMsgPassIn As String, ByRef sOriWorksheetName As String, ByRef sControlDesc As String)
+    Public Sub ps_ImportAdvIntercoEliminationExcelValidation_Error(ByRef tblErrorLog As DataTable, ByRef sColumnIndex As String, ByRef sRowCode As String, ByRef iErrorType As String, Optional ByRef sErrorMsgPassIn As String = "", Optional ByRef sOriWorksheetName As String = "", Optional ByRef sControlDesc As String = "")
         Dim iErrorRowCnt As Integer
         Dim sErrorMsg As String
 

@@ -6,6 +6,21 @@ Imports FMergeBusiness.clsCommonUseCode
 Partial Public Class clsAutomationIntercoElimination
     Inherits FMergeBusiness.clsData
 
+    ' The error codes ps_ImportIntercoEliminationExcelValidation_Error turns into messages, by the
+    ' check of the entity account exclusion sheet that fails.
+    Enum c_AutomationIntercoElimination_EntityAccExclusion_ER
+        EntityICode = 15
+        EntityNotInSelection = 14
+        WrongDirection = 16
+        AccNotBelongedToEntityI = 17
+        NotFound = 15
+    End Enum
+
+    ' The same for the adjustment variance account sheet.
+    Enum c_AutomationIntercoElimination_AdjVarAcc_ER
+        NotFound = 15
+    End Enum
+
 #Region "Global Variable"
 
     Dim pclsAutomationCOA As New RalviRel.clsAutomationCOA

@@ -33,6 +33,27 @@ Partial Public Class clsAutomationIntercoOffset
     Public Overrides Function gf_Validate() As Boolean
     End Function
 
+    ' The import file must be named and must exist before the sheet is read.
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtLocation As DrateTix.FMerge_TextBox) As Boolean
+        Try
+            gf_Validate = True
+            ErrorProvider.Clear()
+            If txtLocation.Text.Trim = "" Then
+                ErrorProvider.SetError(txtLocation, resourcesError.GetString("InvalidFile"))
+                txtLocation.Focus()
+                Return False
+            End If
+            If Not File.Exists(txtLocation.Text.Trim) Then
+                ErrorProvider.SetError(txtLocation, "Error - Excel File does not exist in this directory, please make sure the directory or the excel file name is correct")
+                txtLocation.Focus()
+                Return False
+            End If
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            Return False
+        End Try
+    End Function
+
 #Region "Copy Function"
     Public Function gf_ValidateCopy(ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Dim i As Integer

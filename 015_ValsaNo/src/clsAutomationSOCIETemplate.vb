@@ -1,6 +1,12 @@
 Partial Public Class clsAutomationSOCIETemplate
     Inherits FMergeBusiness.clsData
 
+    ' Which column gf_ValidatedSOCIETempCodeDesc looks the value up in: 1 the code, else the description.
+    Enum SearchCodeDesc
+        SOCIETempCode = 1
+        SOCIETempDesc = 2
+    End Enum
+
     Private pclsEntity As New FMergeBusiness.clsEntity
     Private pclsTrxAdvIntercoStockImportBatch As New clsTrxAdvIntercoStockImportBatch
     Private pclsAutomationCOA As New RalviRel.clsAutomationCOA

@@ -59,7 +59,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch : Inherits clsData
     ''' The export option list depends on blnSubGroup, while the import list always uses
     ''' AdvInterInvInvTranOption. Either combo may be Nothing and is then left alone.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As Label, ByRef blnSubGroup As Boolean, ByRef cboExportOption As FMerge_LookUp, ByRef cboImportOption As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As Label, ByRef blnSubGroup As Boolean, Optional ByRef cboExportOption As FMerge_LookUp = Nothing, Optional ByRef cboImportOption As FMerge_LookUp = Nothing) As Boolean
         Try
             pgTransactionYearType = TransactionYearType
             ' The period label shows the year type rather than a fixed caption.

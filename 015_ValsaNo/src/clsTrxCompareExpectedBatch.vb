@@ -18,6 +18,7 @@ Public Class clsTrxCompareExpectedBatch
     Inherits FMergeBusiness.clsData
 
     Dim pclsAutomationCOA As New RalviRel.clsAutomationCOA
+    Dim pclsConnection As New clsConnection
     Dim pclsTrxAdvIntercoStockImportBatch As New clsTrxAdvIntercoStockImportBatch
     Dim pclsAutomationCFTemplate As New clsAutomationCFTemplate
     Dim pclsTrxCompareBatchCommon As New clsTrxCompareBatchCommon

@@ -3,6 +3,8 @@ Imports FMergeBusiness
 Partial Public Class clsTrxDataExtractExportConsol
     Inherits clsData
 
+    Private pclsAutomationCOA As New RalviRel.clsAutomationCOA
+
     Public Overrides Function gf_DeleteRecord() As Boolean
     End Function
 

@@ -12,6 +12,13 @@ Imports FMergeBusiness.clsExtended
 ''' </summary>
 Public Class clsWCompareJournal
 
+    ' The segment kinds, numbered as the journal grid's segment columns that clsJournalEntry's lookups take.
+    Enum enumSegmentType
+        eBizSegment = 4
+        eCusLocation = 5
+        eCusAssets = 6
+    End Enum
+
     ''' <summary>
     ''' Copied from TransactionYearType by gf_IntializeForm and shown in the period label.
     ''' </summary>

@@ -64,6 +64,19 @@ namespace ChartFX.Tests
                 get { return values[point]; }
                 set { values[point] = value; }
             }
+
+            public double this[int point]
+            {
+                get { return values[point]; }
+                set { values[point] = value; }
+            }
+
+            public bool HasData
+            {
+                get { return values.Length != 0; }
+            }
+
+            public bool Shared { get; set; }
         }
 
         [Fact]

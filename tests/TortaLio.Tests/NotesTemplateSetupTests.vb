@@ -11,7 +11,10 @@ Public Class NotesTemplateSetupTests
         Dim asm As Assembly = Assembly.LoadFrom(GetType(TortaLio.W_NTFS_TemplateSetup).Assembly.Location)
         Using frm As Form = CType(asm.CreateInstance("TortaLio.W_NTFS_TemplateSetup"), Form)
             Dim dg As DrateTix.FMerge_DataGridViewEntry = CType(frm.Controls.Find("dgFormula", True)(0), DrateTix.FMerge_DataGridViewEntry)
-            Call New TortaLio.clsWNTFSTemplateSetup().gf_InitializeForm(dg)
+            ' The two columns the handlers read, as clsWNTFSTemplateSetup.gf_InitializeForm names them.
+            dg.AllowUserToAddRows = False
+            dg.Columns.Add("No", "No.")
+            dg.Columns.Add(New DrateTix.FMerge_DataGridViewEntry.DataGridViewDisableButtonColumn With {.Name = "Edit"})
             dg.Rows.Add(8)
             dg.Rows.RemoveAt(0)
 

@@ -298,7 +298,7 @@ namespace ChartFX.WinForms {
 
   #region class AxisCollection
 
-  public abstract class AxisCollection : RequiresAmbientCollection, IListPersist {
+  public abstract partial class AxisCollection : RequiresAmbientCollection, IListPersist {
     protected abstract Axis NewMainAxis();
 
     internal AxisCollection(IAmbient ambient)

@@ -1,3 +1,4 @@
+using System.Drawing;
 using ChartFX.WinForms.Internal;
 
 namespace ChartFX.WinForms
@@ -17,8 +18,80 @@ namespace ChartFX.WinForms
 		private ref IScaleCalculator lq => ref cachedScaleData;
 
 		internal void GetScaleLimits(out double min, out double max, bool scaled) { GetScaledRange(out min, out max, scaled); }
+		internal void GetScaleRange(out double min, out double max, bool scaled) { GetScaledRange(out min, out max, scaled); }
 		internal void GetMinMax(out double min, out double max, bool scaled) { GetScaledRange(out min, out max, scaled); }
 		internal ValueFormat GetValueFormat() { return GetActiveFormat(); }
 		internal Pane Pane { get { return GetPane(); } }
+	}
+
+	// The painter and the panes ask the axes to paint, collect, rescale and hit-test under the short name.
+	public abstract partial class AxisCollection
+	{
+		internal void a(ScaleInfoBase scaleInfo, IGraphicsEx g, RepaintFlags repaint, ref Rectangle bounds) { PaintAxes(scaleInfo, g, repaint, ref bounds); }
+		internal AxisPaint a(MarkPainter painter, Rectangle[] bounds, AxisPaint paint) { return CollectPaint(painter, bounds, paint); }
+		internal void a(MarkPainter painter) { UpdateScale(painter); }
+		internal IUIObject a(MarkPainter painter, Rectangle[] bounds, int mouseX, int mouseY, bool byCharts) { return FindUIObject(painter, bounds, mouseX, mouseY, byCharts); }
+	}
+
+	/// <summary>The X axes of the chart; the first is the main X axis.</summary>
+	public sealed class AxisXCollection : AxisCollection
+	{
+		internal AxisXCollection(IAmbient ambient) : base(ambient)
+		{
+		}
+
+		protected override Axis NewMainAxis()
+		{
+			return new AxisX(true);
+		}
+
+		protected override object NewItem()
+		{
+			return new AxisX();
+		}
+
+		public new AxisX this[int index]
+		{
+			get { return (AxisX)base[index]; }
+		}
+	}
+
+	/// <summary>The Y axes of a pane; the first is the pane's main Y axis.</summary>
+	public sealed class AxisYCollection : AxisCollection
+	{
+		private readonly Pane pane;
+
+		internal AxisYCollection(IAmbient ambient, Pane pane) : base(ambient)
+		{
+			this.pane = pane;
+			this[0].SetPane(pane);
+		}
+
+		protected override Axis NewMainAxis()
+		{
+			return new AxisY(true);
+		}
+
+		protected override object NewItem()
+		{
+			AxisY axis = new AxisY();
+			axis.SetPane(pane);
+			return axis;
+		}
+
+		public new AxisY this[int index]
+		{
+			get { return (AxisY)base[index]; }
+		}
+	}
+}
+
+namespace ChartFX.WinForms
+{
+	// The painters read the view angles on the engine itself.
+	internal sealed partial class Engine3D
+	{
+		internal int AngleX { get { return ((IEngine3D)this).AngleX; } }
+		internal int AngleY { get { return ((IEngine3D)this).AngleY; } }
 	}
 }

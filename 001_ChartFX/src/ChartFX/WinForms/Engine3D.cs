@@ -10,7 +10,7 @@ namespace ChartFX.WinForms
     /// Projects chart shapes from 3D to 2D and draws them. It owns the brushes and pens chosen by
     /// SelectColor until ReleaseGraphics, EndPaint or Dispose.
     /// </summary>
-    internal sealed class Engine3D : IEngine3D, IDisposable
+    internal sealed partial class Engine3D : IEngine3D, IDisposable
     {
         internal const double ObliqueScaleX = 0.35355;
         internal const double ObliqueScaleY = 0.35355;

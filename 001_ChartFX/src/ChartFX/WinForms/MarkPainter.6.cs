@@ -39,7 +39,7 @@ namespace ChartFX.WinForms
             {
                 this.m_nAccumulate |= ACCUMFLAG.PerValue;
             }
-            if (this.m_modeHighlight != HighlightState.None)
+            if (this.m_modeHighlight != HighlightModes.None)
             {
                 this.m_highlight.ConnectedMarkers = this.m_bConnectedMarkers;
             }

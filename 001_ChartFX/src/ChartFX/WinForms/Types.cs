@@ -581,18 +581,6 @@ namespace ChartFX.WinForms
         Transpose = 0x80,
     }
     [System.Flags]
-    public enum DrawTextStyles
-    {
-        None = 0,
-        LimitLineSpacing = 0x1,
-        NoClipping = 0x2,
-        RichText = 0x4,
-        RightAlignBug = 0x8,
-        Rtf = 0x10,
-        SingleLine = 0x20,
-        WordBreak = 0x40,
-    }
-    [System.Flags]
     public enum LegendBoxStyles
     {
         None = 0,

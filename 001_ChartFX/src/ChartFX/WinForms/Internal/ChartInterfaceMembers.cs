@@ -1,3 +1,4 @@
+using System;
 using System.Drawing;
 using ChartFX.WinForms.Internal.Highlight;
 using ChartFX.WinForms.Internal.UI;
@@ -288,6 +289,7 @@ namespace ChartFX.WinForms.Internal
 		ScaleInfoBase ScaleInfo { get; }
 		AttributesBase GlobalAttributes { get; }
 		void GetSeriesAxes(int series, out AxisX axisX, out AxisY axisY);
+		void ReplaceAxis(Axis oldAxis, Axis newAxis);
 	}
 
 	public partial interface IDataAmbient
@@ -314,5 +316,24 @@ namespace ChartFX.WinForms.Internal
 		void MoveTo3D(IGraphicsEx g, int x, int y, int z);
 		void LineTo3D(IGraphicsEx g, Pen pen, int x, int y, int z);
 		void Trapezoid(IGraphicsEx g, Point3D from, Point3D to, Brush brush, Pen pen, Brush shadeBrush, Face face, Flag3D flags, int bottomOffset, int topOffset);
+	}
+
+	public partial interface IFrame : IDisposable
+	{
+		IAdornment Border { get; set; }
+		IAdornment Background { get; set; }
+		int IgnoreLayout { get; set; }
+		bool HasSize { get; set; }
+		bool FullBorder { get; }
+		Point Origin { get; }
+		void Add(IDockableBar bar, bool designMode);
+		void PostAdd(IDockableBar bar);
+		void DeleteAll(bool disposing, object controlMain);
+		void AddObjectToShow(object objToShow);
+		void SendBarEvent(BarEvent barEvent, object objParam);
+		void RecalcLayout(IGraphicsEx gx, LayoutFlag flags);
+		PaintBar Paint(IGraphicsEx gx, ref Rectangle r, PaintBar paintBar);
+		PaintBar PaintInClient(IGraphicsEx gx, ref Rectangle r, PaintBar paint);
+		IAdornment GetAdornmentInfo(ref AdornmentInfo info);
 	}
 }

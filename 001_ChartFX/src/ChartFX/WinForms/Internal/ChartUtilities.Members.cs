@@ -49,6 +49,12 @@ namespace ChartFX.WinForms
 			Swap(ref a, ref b);
 		}
 
+		/// <summary>Hands back the rectangle worked on as the result.</summary>
+		public static void a(out Rectangle result, ref Rectangle worked)
+		{
+			result = worked;
+		}
+
 		public static void SwapPoints<T>(ref T a, ref T b)
 		{
 			Swap(ref a, ref b);
@@ -134,6 +140,18 @@ namespace ChartFX.WinForms
 		public static bool IsHorizontal(DockArea dock)
 		{
 			return dock == DockArea.Top || dock == DockArea.Bottom;
+		}
+
+		/// <summary>True for a side dock (left or right), where bars stand upright.</summary>
+		public static bool a(DockArea dock)
+		{
+			return !IsHorizontal(dock);
+		}
+
+		/// <summary>True for a top or bottom dock.</summary>
+		public static bool b(DockArea dock)
+		{
+			return IsHorizontal(dock);
 		}
 
 		public static double DateToValue(DateTime date)
@@ -250,6 +268,32 @@ namespace ChartFX.WinForms
 				ok = dialog.ShowDialog() == DialogResult.OK;
 				return ok ? dialog.Font : font;
 			}
+		}
+
+		// --- owner-drawn menu items ---
+
+		/// <summary>A menu's draw request as a command item's: font null takes the menu's font.</summary>
+		public static DrawItemCmdEventArgs a(DrawItemEventArgs e, Font font, int index)
+		{
+			DrawItemCmdState state = 0;
+			if ((e.State & DrawItemState.Selected) != 0)
+				state |= DrawItemCmdState.Selected;
+			if ((e.State & (DrawItemState.Disabled | DrawItemState.Grayed)) != 0)
+				state |= DrawItemCmdState.Disabled;
+			if ((e.State & DrawItemState.Default) != 0)
+				state |= DrawItemCmdState.Default;
+			if ((e.State & DrawItemState.ComboBoxEdit) != 0)
+				state |= DrawItemCmdState.ComboBoxEdit;
+			return new DrawItemCmdEventArgs(e.Graphics, font ?? e.Font, e.Bounds, index, state, e.Index, 0);
+		}
+
+		/// <summary>A menu's measure request as a command item's, starting from the menu's own sizes.</summary>
+		public static MeasureItemCmdEventArgs a(MeasureItemEventArgs e, Font font, int index, int subIndex)
+		{
+			MeasureItemCmdEventArgs args = new MeasureItemCmdEventArgs(e.Graphics, font, index, subIndex);
+			args.ItemWidth = e.ItemWidth;
+			args.ItemHeight = e.ItemHeight;
+			return args;
 		}
 
 		// --- disposal ---

@@ -42,4 +42,58 @@ namespace ChartFX.WinForms.Internal
 			nID2 = id2;
 		}
 	}
+
+	/// <summary>A command item to be drawn by its owner: where, in which state, with its sub-index and parameter (a colour for colour items).</summary>
+	public class DrawItemCmdEventArgs : EventArgs
+	{
+		private readonly Graphics graphics;
+		private readonly Font font;
+		private readonly Rectangle bounds;
+		private readonly int index;
+		private readonly DrawItemCmdState state;
+		private readonly int subIndex;
+		private readonly int param;
+
+		public DrawItemCmdEventArgs(Graphics graphics, Font font, Rectangle bounds, int index, DrawItemCmdState state, int subIndex, int param)
+		{
+			this.graphics = graphics;
+			this.font = font;
+			this.bounds = bounds;
+			this.index = index;
+			this.state = state;
+			this.subIndex = subIndex;
+			this.param = param;
+		}
+
+		public Graphics Graphics { get { return graphics; } }
+		public Font Font { get { return font; } }
+		public Rectangle Bounds { get { return bounds; } }
+		public int Index { get { return index; } }
+		public DrawItemCmdState State { get { return state; } }
+		public int SubIndex { get { return subIndex; } }
+		public int Param { get { return param; } }
+	}
+
+	/// <summary>A command item to be measured by its owner, who answers its width and height.</summary>
+	public class MeasureItemCmdEventArgs : EventArgs
+	{
+		private readonly Graphics graphics;
+		private readonly int index;
+		private readonly int subIndex;
+
+		public MeasureItemCmdEventArgs(Graphics graphics, Font font, int index, int subIndex)
+		{
+			this.graphics = graphics;
+			Font = font;
+			this.index = index;
+			this.subIndex = subIndex;
+		}
+
+		public Graphics Graphics { get { return graphics; } }
+		public Font Font { get; set; }
+		public int Index { get { return index; } }
+		public int SubIndex { get { return subIndex; } }
+		public int ItemWidth { get; set; }
+		public int ItemHeight { get; set; }
+	}
 }

@@ -54,7 +54,9 @@ namespace ChartFX.WinForms.Internal
 	/// <summary>An IGraphicsEx over a System.Drawing.Graphics; disposing it disposes the Graphics.</summary>
 	public sealed class GraphicsEx : IGraphicsEx
 	{
-		private readonly Graphics graphics;
+		private Graphics graphics;
+		// False when the Graphics is lent by its owner (a paint event), who disposes it.
+		private readonly bool ownsGraphics = true;
 		private object currentObject;
 		private SmoothFlags smooth;
 
@@ -63,9 +65,27 @@ namespace ChartFX.WinForms.Internal
 			this.graphics = graphics;
 		}
 
+		public GraphicsEx(Graphics graphics, bool ownsGraphics)
+		{
+			this.graphics = graphics;
+			this.ownsGraphics = ownsGraphics;
+		}
+
+		/// <summary>The Graphics drawn on; set to null to let go of a borrowed one before disposing.</summary>
 		public Graphics Graphics
 		{
 			get { return graphics; }
+			set { graphics = value; }
+		}
+
+		/// <summary>Draws the text aligned about the point, turned by angle degrees about it.</summary>
+		public void DrawStringAngle(string text, Font font, Brush brush, PointF point, StringFormat format, float angle)
+		{
+			GraphicsState state = graphics.Save();
+			graphics.TranslateTransform(point.X, point.Y);
+			graphics.RotateTransform(-angle);
+			graphics.DrawString(text, font, brush, 0, 0, format);
+			graphics.Restore(state);
 		}
 
 		public object CurrentObject
@@ -139,7 +159,8 @@ namespace ChartFX.WinForms.Internal
 
 		public void Dispose()
 		{
-			graphics.Dispose();
+			if (graphics != null && ownsGraphics)
+				graphics.Dispose();
 		}
 	}
 }

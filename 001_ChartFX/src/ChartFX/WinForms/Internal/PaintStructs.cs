@@ -129,7 +129,7 @@ namespace ChartFX.WinForms.Internal
 		public bool bFirstInGroup;
 		public double dataOffset;
 		public double gridOffset;
-		public double labelOffset;
+		public int labelOffset;
 		public double paintMin;
 		public int adjustedSize;
 		public int iDir;

@@ -591,8 +591,8 @@ namespace ChartFX.WinForms.Internal
         Right = 0x2,
         Up = 0x4,
         Down = 0x8,
-        Horizontal = 0x10,
-        Vertical = 0x20,
+        Horizontal = Left | Right,
+        Vertical = Up | Down,
     }
     [System.Flags]
     public enum ObjFlags : long
@@ -890,6 +890,18 @@ namespace ChartFX.WinForms.Internal
         void OnAdornmentDirty(bool dirtyLayout, bool dirtyTexture);
         void RecalcLayout(bool even);
     }
+    [System.Flags]
+    public enum DrawTextStyles
+    {
+        None = 0,
+        LimitLineSpacing = 0x1,
+        NoClipping = 0x2,
+        RichText = 0x4,
+        RightAlignBug = 0x8,
+        Rtf = 0x10,
+        SingleLine = 0x20,
+        WordBreak = 0x40,
+    }
     public partial interface IAmbient : IAmbientDisplay
     {
         void UpdateScaleInfo(IGraphicsEx gx, bool printing, Rectangle bounds);
@@ -1069,6 +1081,7 @@ namespace ChartFX.WinForms.Internal
     public partial interface IDataEx : IData
     {
         new int Series { get; set; }
+        new int Points { get; set; }
         void Clear();
         bool CommitChanges();
         void AdjustSize(IDataArrayEx array, int series, int point);
