@@ -163,4 +163,15 @@ Partial Public Class M_GroupAccess
         End Try
     End Sub
 
+    Private Sub dgSubMenu_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgSubMenu.CellValueChanged
+        ' Loading and the select-all routines raise blnIsFormLoad and write dtblGroupAccess themselves.
+        If blnIsFormLoad = True Or e.RowIndex < 0 Then Exit Sub
+        Dim sColumn As String = dgSubMenu.Columns(e.ColumnIndex).Name
+        If Not sColumn.StartsWith("GA_") Then Exit Sub
+        Dim dtRowSave() As DataRow = pclsGroupAccess.dtblGroupAccess.Select("UserPrivilege_DetailCode='" & Replace(dgSubMenu.Rows(e.RowIndex).Cells("UserPrivilege_DetailCode").Value, "'", "''") & "'")
+        If dtRowSave.Length > 0 Then dtRowSave(0).Item(sColumn) = dgSubMenu.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
+        mblnDirty = Modified.Yes
+        iDeleteDirty = 1
+    End Sub
+
 End Class

@@ -86,9 +86,6 @@ Public Class Rpt_Reports_BS
     Private Sub Rpt_Reports_BS_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             If chkSaveUponClosing.Checked Then
-                ' The shared settings key is reset here so this form's settings are written under
-                ' its own name.
-                gsXmlDoc = "BSReport"
                 Call gs_Save_Rpt_Reports_BS(Me.Name, Me.rdYearToDate, _
                                           Me.rdAnalysisYearly, Me.rdAnalysisQuarterly, Me.rdAnalysisComparison, _
                                           Me.cboGroup, Me.cboEntity, Me.cboDetails, _
@@ -109,7 +106,7 @@ Public Class Rpt_Reports_BS
             pclsBalanceSheet.gf_IntializeForm(cboFromPeriod, cboGroup, cboEntity, chkRemoveZero, chkShowDetail, cboLevel, lblFromPeriod)
             pclsBalanceSheet.gf_IntializeForm(dgReportList)
             pclsProfitLoss.gf_IntializeForm(cboDetails)
-            gf_initializeCheckBox(gs_AppName, gsXmlDoc, False, False, chkSaveUponClosing, True, "BS Report")
+            gf_initializeCheckBox(chkSaveUponClosing)
         Catch ex As Exception
 
         End Try
@@ -117,9 +114,8 @@ Public Class Rpt_Reports_BS
 
 
     Private Sub Rpt_Reports_BS_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        gsXmlDoc = "BSReport"
-        ' gsXmlDoc is shared, so it must be set before the saved settings are read.
-        gf_FormLoad_PreviousFormSetting(Me, gsXmlDoc, True)
+        ' Settings are read under the form's name, the key the closing save writes them under.
+        FormLoad_PreviousFormSetting(Me, Me.Name, True)
         ' Applies the radio button rules to the view restored above. The handler reads neither
         ' sender nor e, so passing Nothing works.
         cboDetails_Validating(Nothing, Nothing)
@@ -335,7 +331,7 @@ Public Class Rpt_Reports_BS
         If lrdButton.Checked = True Then
             gf_retrieveLookUpPeriod(cboFromPeriod)
             ' Year to date and multiple period use the transaction year type as the period label.
-            lblFromPeriod.Text = gs_TransactionYearType
+            lblFromPeriod.Text = clsData.TransactionYearType
             cboFromPeriod.Focus()
             rdCommonEvent()
             chkCompare.Checked = False

@@ -18,7 +18,7 @@ Public Class Rpt_Reports_TB_Acquisition
     Private Sub Rpt_Reports_TB_Acquisition_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         ' If the user's group may not view this form, it closes as soon as it is shown.
-        If clsData.gf_ValidateAllowViewForm(mdlGeneratedCode.modControl, "AcqDispRpt", "", clsData.UserGroupId) = False Then
+        If clsData.gf_ValidateAllowViewForm("AcqDispRpt", clsData.UserGroupId, True) = False Then
             Me.Close()
         End If
 

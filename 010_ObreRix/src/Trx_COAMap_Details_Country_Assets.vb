@@ -119,7 +119,7 @@ Public Class Trx_COAMap_Details_Country_Assets
 
                 drImport = dsImport.Tables(0).Rows(0)
 
-                With FMergeBusiness.clsExtended
+                With New FMergeBusiness.clsExtended
 
                     txtAccountCode.Text = .IsDBStrNull(drImport("COA_Code"))
                     txtDescription.Text = .IsDBStrNull(drImport("Description"))

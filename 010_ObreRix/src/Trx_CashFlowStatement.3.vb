@@ -6,7 +6,7 @@ Imports System.Threading
 Partial Public Class Trx_CashFlowStatement
     Inherits bsForm
 
-    Private Sub dgvCashFlowMovement_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvCashFlowMovement_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvCashFlowMovement.CellValueChanged
 
         With dgvCashFlowMovement
 
@@ -33,7 +33,7 @@ Partial Public Class Trx_CashFlowStatement
         mblnDirty = Modified.Yes
     End Sub
 
-    Private Sub dgvCashFlowMovement_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs)
+    Private Sub dgvCashFlowMovement_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgvCashFlowMovement.RowsRemoved
 
         Try
             If bIsLoadForm = False Then
@@ -55,7 +55,7 @@ Partial Public Class Trx_CashFlowStatement
 
     End Sub
 
-    Private Sub dgvTransferInOut_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub dgvTransferInOut_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvTransferInOut.CellBeginEdit
 
         If dgvTransferInOut.SelectedCells.Count > 0 Then
             ' The lookup for the selected column is prepared before editing starts, so the cell
@@ -75,7 +75,7 @@ Partial Public Class Trx_CashFlowStatement
 
     End Sub
 
-    Private Sub dgvTransferInOut_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvTransferInOut_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvTransferInOut.CellEndEdit
 
         With dgvTransferInOut
             If .SelectedCells.Count > 0 Then
@@ -105,13 +105,13 @@ Partial Public Class Trx_CashFlowStatement
         End With
     End Sub
 
-    Private Sub dgvTransferInOut_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvTransferInOut_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvTransferInOut.CellLeave
         ' Leaving a cell runs the same recompute as ending an edit. bCellIsChange is cleared after
         ' the first run, so the second call only clears the error text.
         dgvTransferInOut_CellEndEdit(sender, e)
     End Sub
 
-    Private Sub dgvTransferInOut_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvTransferInOut_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvTransferInOut.CellValueChanged
         With dgvTransferInOut
             If Not bIsLoadForm Then
                 'Boolean Variable change upon change of new row.
@@ -131,7 +131,7 @@ Partial Public Class Trx_CashFlowStatement
         mblnDirty = Modified.Yes
     End Sub
 
-    Private Sub dgvTransferInOut_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs)
+    Private Sub dgvTransferInOut_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgvTransferInOut.RowsRemoved
 
         Try
             If bIsLoadForm = False Then
@@ -150,7 +150,7 @@ Partial Public Class Trx_CashFlowStatement
 
     End Sub
 
-    Private Sub dgvNonCashIncome_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub dgvNonCashIncome_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvNonCashIncome.CellBeginEdit
 
         If dgvNonCashIncome.SelectedCells.Count > 0 Then
             pclsCashFlowStatement.gf_IncomeExpenditureDatagridLookupColumn(dgvNonCashIncome, dgvNonCashIncome.SelectedCells(0).ColumnIndex)
@@ -164,7 +164,7 @@ Partial Public Class Trx_CashFlowStatement
 
     End Sub
 
-    Private Sub dgvNonCashIncome_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvNonCashIncome_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvNonCashIncome.CellEndEdit
 
         With dgvNonCashIncome
             If .SelectedCells.Count > 0 Then
@@ -192,11 +192,11 @@ Partial Public Class Trx_CashFlowStatement
 
     End Sub
 
-    Private Sub dgvNonCashIncome_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvNonCashIncome_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvNonCashIncome.CellLeave
         dgvNonCashIncome_CellEndEdit(sender, e)
     End Sub
 
-    Private Sub dgvNonCashIncome_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvNonCashIncome_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvNonCashIncome.CellValueChanged
         With dgvNonCashIncome
             If Not bIsLoadForm Then
                 'Boolean Variable change upon change of new row.
@@ -216,7 +216,7 @@ Partial Public Class Trx_CashFlowStatement
         mblnDirty = Modified.Yes
     End Sub
 
-    Private Sub dgvNonCashIncome_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs)
+    Private Sub dgvNonCashIncome_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgvNonCashIncome.RowsRemoved
 
         Try
             If bIsLoadForm = False Then
@@ -235,7 +235,7 @@ Partial Public Class Trx_CashFlowStatement
 
     End Sub
 
-    Private Sub dgvNonCashIncome_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvNonCashIncome_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvNonCashIncome.CellClick
         With dgvNonCashIncome
             If .SelectedCells.Count > 0 Then
                 If e.ColumnIndex = 3 Then
@@ -257,7 +257,7 @@ Partial Public Class Trx_CashFlowStatement
         End With
     End Sub
 
-    Private Sub dgvMIAcqDisp_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub dgvMIAcqDisp_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvMIAcqDisp.CellBeginEdit
         With dgvMIAcqDisp
             If .SelectedCells.Count > 0 Then
 
@@ -273,7 +273,7 @@ Partial Public Class Trx_CashFlowStatement
         End With
     End Sub
 
-    Private Sub dgvMIAcqDisp_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvMIAcqDisp_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMIAcqDisp.CellEndEdit
 
         With dgvMIAcqDisp
             If .SelectedCells.Count > 0 Then
@@ -299,11 +299,11 @@ Partial Public Class Trx_CashFlowStatement
         End With
     End Sub
 
-    Private Sub dgvMIAcqDisp_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvMIAcqDisp_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMIAcqDisp.CellLeave
         dgvMIAcqDisp_CellEndEdit(sender, e)
     End Sub
 
-    Private Sub dgvMIAcqDisp_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvMIAcqDisp_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMIAcqDisp.CellValueChanged
         With dgvMIAcqDisp
             If Not bIsLoadForm Then
                 'Boolean Variable change upon change of new row.
@@ -323,7 +323,7 @@ Partial Public Class Trx_CashFlowStatement
         mblnDirty = Modified.Yes
     End Sub
 
-    Private Sub dgvMIAcqDisp_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs)
+    Private Sub dgvMIAcqDisp_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgvMIAcqDisp.RowsRemoved
 
         Try
             If bIsLoadForm = False Then
@@ -342,7 +342,7 @@ Partial Public Class Trx_CashFlowStatement
 
     End Sub
 
-    Private Sub dgvMIAcqDisp_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvMIAcqDisp_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMIAcqDisp.CellClick
         Dim BckProcess As System.Threading.Thread
         Try
             With dgvMIAcqDisp

@@ -21,6 +21,13 @@ Module globalModule
     ''' </summary>
     Public Version As String = My.Application.Info.Version.ToString(3)
 
+    ''' <summary>
+    ''' The texts the formula screens compare and fill their fields with.
+    ''' </summary>
+    Public Const gc_strEmptyString As String = ""
+    Public Const gc_strPlus As String = "+"
+    Public Const gc_strMinus As String = "-"
+
     Public SplashFrom As Animated
 
     ''' <summary>
@@ -36,6 +43,13 @@ Module globalModule
         Catch ex As Exception
 
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Turns off the progress screen BackgroundProcessBar shows, which closes it.
+    ''' </summary>
+    Public Sub CloseSplashForm()
+        SplashFrom.LoadingCircle1.Active = False
     End Sub
 
 End Module

@@ -69,6 +69,15 @@ Partial Public Class M_InvTELNODORSetup_Main
     ''' </summary>
     Private iDeleteDirty As Integer
 
+    ' Summary row on screen, for the up and down buttons.
+    Private iCurRow As Integer
+    ' Set when a grid cell's value changes; the end-edit handler recomputes once and clears it.
+    Private bCellIsChange As Boolean
+    ' 1 while the close button is being handled.
+    Private iClickTime As Integer
+    ' The setup this record brings its balances forward from.
+    Private sFinLinkInvTELNODORSetupCode As String
+
 #End Region
 
 #Region "*********Toolbar Router*********"

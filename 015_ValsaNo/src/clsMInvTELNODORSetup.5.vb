@@ -97,7 +97,7 @@ Partial Public Class clsMInvTELNODORSetup : Inherits clsData
                 End With
             End If
 
-            If iType = TYPE.Tranx Then
+            If iType = enumDGVType.Tranx Then
                 With dgvTranx
                     If .Rows.Count > 0 Then
                         ' Rows must be walked forward, because each row's carried-forward amount
@@ -205,7 +205,7 @@ Partial Public Class clsMInvTELNODORSetup : Inherits clsData
                 End With
             End If 'iType = TYPE.Tranx
 
-            If iType = TYPE.Sales Then
+            If iType = enumDGVType.Sales Then
                 With dgvSales
                     If .Rows.Count > 0 Then
                         For iRow As Integer = iRowIndex To .Rows.Count - 1
@@ -286,7 +286,7 @@ Partial Public Class clsMInvTELNODORSetup : Inherits clsData
                 End With
             End If 'iType = TYPE.Sales
 
-            If iType = TYPE.Cost Then
+            If iType = enumDGVType.Cost Then
                 With dgvCost
                     If .Rows.Count > 0 Then
                         For iRow As Integer = iRowIndex To .Rows.Count - 1
@@ -360,7 +360,7 @@ Partial Public Class clsMInvTELNODORSetup : Inherits clsData
 
             ' This must run after the Tranx, Sales and Cost passes because it reads their
             ' DataTables by Fin_Period_Code, never their grids.
-            If iType = TYPE.Tranx Or iType = TYPE.Sales Or iType = TYPE.Cost Or iType = TYPE.UnrealizedProfit Then
+            If iType = enumDGVType.Tranx Or iType = enumDGVType.Sales Or iType = enumDGVType.Cost Or iType = enumDGVType.UnrealizedProfit Then
                 With dgvUnrealProf
                     If .Rows.Count > 0 Then
                         For iRow As Integer = iRowIndex To .Rows.Count - 1
@@ -615,7 +615,7 @@ Partial Public Class clsMInvTELNODORSetup : Inherits clsData
                 End With
             End If 'iType = TYPE.Tranx Or iType = TYPE.Sales Or iType = TYPE.Cost Or iType = TYPE.UnrealizedProfit
 
-            If iType = TYPE.Tranx Or iType = TYPE.Sales Or iType = TYPE.Cost Or iType = TYPE.UnrealizedProfit Or iType = TYPE.DTA Then
+            If iType = enumDGVType.Tranx Or iType = enumDGVType.Sales Or iType = enumDGVType.Cost Or iType = enumDGVType.UnrealizedProfit Or iType = enumDGVType.DTA Then
                 With dgvDTA
                     If .Rows.Count > 0 Then
                         For iRow As Integer = iRowIndex To .Rows.Count - 1
@@ -853,7 +853,7 @@ Partial Public Class clsMInvTELNODORSetup : Inherits clsData
             ' This runs for every iType and runs last, so the disposal grid shows URPBf and
             ' URPReconBf after the Tranx and unrealised profit passes may have rewritten them. A
             ' period with no disposal row shows 0.
-            If iType = TYPE.Tranx Or iType = TYPE.Sales Or iType = TYPE.Cost Or iType = TYPE.UnrealizedProfit Or iType = TYPE.DTA Or iType = TYPE.Disposal Then
+            If iType = enumDGVType.Tranx Or iType = enumDGVType.Sales Or iType = enumDGVType.Cost Or iType = enumDGVType.UnrealizedProfit Or iType = enumDGVType.DTA Or iType = enumDGVType.Disposal Then
                 With dgvDisp
                     If .Rows.Count > 0 Then
                         For iRow As Integer = iRowIndex To .Rows.Count - 1

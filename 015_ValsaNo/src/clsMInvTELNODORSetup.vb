@@ -4,6 +4,16 @@ Imports FMergeBusiness.clsData
 Partial Public Class clsMInvTELNODORSetup
     Inherits FMergeBusiness.clsData
 
+    ' The grids gf_DGVCompute is told about, numbered as the screen passes them.
+    Enum enumDGVType
+        Tranx = 0
+        Sales = 1
+        Cost = 2
+        UnrealizedProfit = 3
+        DTA = 4
+        Disposal = 5
+    End Enum
+
 #Region "Store form variable"
 
     Public pgTransactionYearType As String

@@ -84,7 +84,12 @@ namespace ChartFX.WinForms
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
 		public TitleCollection Titles
 		{
-			get { return titleCollection; }
+			get
+			{
+				if (titleCollection == null)
+					titleCollection = new TitleCollection(this);
+				return titleCollection;
+			}
 		}
 
 		[DefaultValue(AxesStyle.FlatFrame)]

@@ -154,6 +154,81 @@ namespace ChartFX.WinForms
 			return IsHorizontal(dock);
 		}
 
+		// The sides of a rectangle as repaint flags: one bit a dock side, 1 << DockArea (see Title.GetRepaintFlag).
+		private const int SideBottom = 1 << (int)DockArea.Bottom;
+		private const int SideLeft = 1 << (int)DockArea.Left;
+		private const int SideRight = 1 << (int)DockArea.Right;
+		private const int SideTop = 1 << (int)DockArea.Top;
+
+		/// <summary>Takes size off the rectangle on each side the flags name.</summary>
+		public static void DeflateRectangle(ref Rectangle rect, RepaintFlags sides, int size)
+		{
+			int s = (int)sides;
+			if ((s & SideLeft) != 0)
+			{
+				rect.X += size;
+				rect.Width -= size;
+			}
+			if ((s & SideRight) != 0)
+				rect.Width -= size;
+			if ((s & SideTop) != 0)
+			{
+				rect.Y += size;
+				rect.Height -= size;
+			}
+			if ((s & SideBottom) != 0)
+				rect.Height -= size;
+		}
+
+		public static void a(ref Rectangle rect, RepaintFlags sides, int size)
+		{
+			DeflateRectangle(ref rect, sides, size);
+		}
+
+		/// <summary>Sets the margin of each side the flags name (margins kept as left, top, right, bottom in
+		/// X, Y, Width, Height) to size.</summary>
+		public static void SetExtent(ref Rectangle margins, RepaintFlags sides, int size)
+		{
+			int s = (int)sides;
+			if ((s & SideLeft) != 0)
+				margins.X = size;
+			if ((s & SideTop) != 0)
+				margins.Y = size;
+			if ((s & SideRight) != 0)
+				margins.Width = size;
+			if ((s & SideBottom) != 0)
+				margins.Height = size;
+		}
+
+		/// <summary>A size turned on its side.</summary>
+		public static void a(ref Size size)
+		{
+			size = new Size(size.Height, size.Width);
+		}
+
+		/// <summary>A rectangle turned on its side about its centre.</summary>
+		public static void a(ref Rectangle rect)
+		{
+			int cx = rect.X + rect.Width / 2;
+			int cy = rect.Y + rect.Height / 2;
+			rect = new Rectangle(cx - rect.Height / 2, cy - rect.Width / 2, rect.Height, rect.Width);
+		}
+
+		public static Color a(int alpha, Color color)
+		{
+			return WithAlpha(alpha, color);
+		}
+
+		public static Font a(Font font, ref bool ok)
+		{
+			return ChooseFont(font, ref ok);
+		}
+
+		public static uint a(IPersistBase ps, string name, uint flags, uint flag, bool defaultValue, bool positive)
+		{
+			return SerializeFlag(ps, name, flags, flag, defaultValue, positive);
+		}
+
 		public static double DateToValue(DateTime date)
 		{
 			return EncodeDate(date);
@@ -215,6 +290,63 @@ namespace ChartFX.WinForms
 		{
 			topColor = Color.FromArgb(color.A, ControlPaint.Light(color));
 			sideColor = Color.FromArgb(color.A, ControlPaint.Dark(color));
+		}
+
+		/// <summary>A colour from alpha and components, each kept within 0..255.</summary>
+		public static Color a(int alpha, int red, int green, int blue)
+		{
+			return Color.FromArgb(Clamp(alpha), Clamp(red), Clamp(green), Clamp(blue));
+		}
+
+		/// <summary>The four shades of a colour for raised and rounded bodies, darkest to lightest, keeping its alpha.</summary>
+		public static void a(Color color, out Color darkest, out Color dark, out Color light, out Color lightest)
+		{
+			darkest = Color.FromArgb(color.A, ControlPaint.DarkDark(color));
+			dark = Color.FromArgb(color.A, ControlPaint.Dark(color));
+			light = Color.FromArgb(color.A, ControlPaint.Light(color));
+			lightest = Color.FromArgb(color.A, ControlPaint.LightLight(color));
+		}
+
+		/// <summary>A new one-pixel pen in the brush's colour (or painting with the brush).</summary>
+		public static Pen a(Brush brush)
+		{
+			SolidBrush solid = brush as SolidBrush;
+			return solid != null ? new Pen(solid.Color) : new Pen(brush);
+		}
+
+		/// <summary>A new pen like pen, in the given colour (the edge shade the border effect asks for).</summary>
+		public static Pen a(Pen pen, Color color, BorderEffect effect)
+		{
+			Pen edge = new Pen(color, pen.Width);
+			edge.DashStyle = pen.DashStyle;
+			return edge;
+		}
+
+		/// <summary>How far a cone or pyramid narrows at position along its height: half at the tip.</summary>
+		public static int a(int position, int half, int height)
+		{
+			return MulDiv(half, position, height);
+		}
+
+		public static Pen CreatePen(Color color, float width)
+		{
+			return new Pen(color, width);
+		}
+
+		public static Pen CreatePen(Color color)
+		{
+			return new Pen(color);
+		}
+
+		/// <summary>A copy of the pen the caller may dispose.</summary>
+		public static Pen ClonePen(Pen pen)
+		{
+			return (Pen)pen.Clone();
+		}
+
+		public static Color GetBorderColor(BorderEffect effect, Color color)
+		{
+			return GetEffectColor(effect, color);
 		}
 
 		public static void GetLightDarkColors(Color color, out Color light, out Color dark)

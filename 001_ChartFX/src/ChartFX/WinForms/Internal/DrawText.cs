@@ -107,7 +107,8 @@ namespace ChartFX.WinForms.Internal
 			return text;
 		}
 
-		/// <summary>Draws the text aligned in the rectangle (turned about its centre when there is an angle).</summary>
+		/// <summary>Draws the text aligned in the rectangle, turned about its centre when there is an angle (a caller
+		/// drawing sideways hands the rectangle turned on its side).</summary>
 		public void DrawString(IGraphicsEx gx, Font font, string text, ref Rectangle rect)
 		{
 			text = Prepare(text);
@@ -123,9 +124,8 @@ namespace ChartFX.WinForms.Internal
 			m.Translate(cx, cy);
 			m.Rotate(-angle / 10f);
 			gx.MultiplyTransform(m, MatrixOrder.Prepend);
-			bool sideways = (angle / 900) % 2 != 0;
-			float w = sideways ? rect.Height : rect.Width;
-			float h = sideways ? rect.Width : rect.Height;
+			float w = rect.Width;
+			float h = rect.Height;
 			gx.DrawString(text, font, Brush, new RectangleF(-w / 2, -h / 2, w, h), format);
 			gx.Restore(state);
 			m.Dispose();

@@ -902,7 +902,7 @@ namespace ChartFX.WinForms.Internal
         SingleLine = 0x20,
         WordBreak = 0x40,
     }
-    public partial interface IAmbient : IAmbientDisplay
+    public partial interface IAmbient : IFrameAmbient
     {
         void UpdateScaleInfo(IGraphicsEx gx, bool printing, Rectangle bounds);
         void PrepareGraphics(IGraphicsEx gx);
