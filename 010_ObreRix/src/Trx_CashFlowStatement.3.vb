@@ -387,7 +387,7 @@ Partial Public Class Trx_CashFlowStatement
 
     End Sub
 
-    Private Sub dgvSummary_labelAdd()
+    Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
 
         ' This is cleared so the form no longer refers to a previously opened record.
         sFinCode = ""
@@ -414,7 +414,7 @@ Partial Public Class Trx_CashFlowStatement
 
     End Sub
 
-    Private Sub dgvSummary_DoubleClick()
+    Private Sub dgvSummary_DoubleClick() Handles dgvSummary.DGV_Ext_CellDoubleClick
 
         ' With no rows there is no current row to read, so the handler exits before CurrentRow is
         ' touched.

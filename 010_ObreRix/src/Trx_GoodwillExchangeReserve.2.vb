@@ -25,7 +25,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
     Friend WithEvents txtTotalDispBalance As DrateTix.FMerge_NumberBox
     Friend WithEvents txtTotalAcqBalance As DrateTix.FMerge_NumberBox
 
-    Private Sub tlbBsForm_ToolBarbtnPrint_Click()
+    Private Sub tlbBsForm_ToolBarbtnPrint_Click() Handles tlbBsForm.ToolBarbtnPrint_Click
         Try
             'Check permission
             If clsData.gf_ValidateViewOnlyForm("GoodwillMonthly", clsData.UserGroupId) = False Then
@@ -54,7 +54,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
         End Try
     End Sub
 
-    Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tabInfomation.Click
         Dim sTemp As String = ""
         ' Returning to the first tab always discards the current entry. The default period and its
         ' end date are reloaded.
@@ -80,7 +80,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
         End If
     End Sub
 
-    Private Sub tabpDetails_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tabpDetails_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
         Dim sTemp As String = ""
         My.Forms.mdiMain.ErrorProvider.Clear()
         ' A value of 1 skips the save prompt and the reset entirely.
@@ -118,7 +118,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
     ''' Any edit marks the record unsaved and flags that the journal should be generated again, then
     ''' refreshes the totals.
     ''' </summary>
-    Private Sub textBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub textBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDescription.TextChanged, txtRemarks.TextChanged, txtOpening.TextChanged, txtGoodwillWrittenOff.TextChanged, txtGoodwillAmortised.TextChanged, numPreviousClosingRate.TextChanged, numCurrentClosingRate.TextChanged
         fMdiForm.ErrorProvider.Clear()
         mblnDirty = clsData.Modified.True
         blnRecal = True
@@ -181,7 +181,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
         End Try
     End Function
 
-    Private Sub ImgbtnGenerate_Click(ByVal sender As Object)
+    Private Sub ImgbtnGenerate_Click(ByVal sender As Object) Handles ImgbtnGenerate.Click
         'Check Permission
 
         fMdiForm.ErrorProvider.Clear()

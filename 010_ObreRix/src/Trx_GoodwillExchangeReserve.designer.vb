@@ -1158,4 +1158,37 @@ Partial Class Trx_GoodwillExchangeReserve
 
     End Sub
 
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents lblRemark As System.Windows.Forms.Label
+    Friend WithEvents lblGroup As System.Windows.Forms.Label
+    Friend WithEvents lbldate As System.Windows.Forms.Label
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents TabAcq As System.Windows.Forms.TabPage
+    Friend WithEvents lblAcqCompute As System.Windows.Forms.Label
+    Friend WithEvents lblAcqBalance As System.Windows.Forms.Label
+    Friend WithEvents lblAcqTotal As System.Windows.Forms.Label
+    Friend WithEvents lblAcqTitle As System.Windows.Forms.Label
+    Friend WithEvents TabDisp As System.Windows.Forms.TabPage
+    Friend WithEvents lblDispCompute As System.Windows.Forms.Label
+    Friend WithEvents lblDispBalance As System.Windows.Forms.Label
+    Friend WithEvents lblDispTotal As System.Windows.Forms.Label
+    Friend WithEvents lblDispTitle As System.Windows.Forms.Label
+    Friend WithEvents lblTotalDispBalance As System.Windows.Forms.Label
+    Friend WithEvents lblTotalAcqBalance As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents lblOpeningBalance As System.Windows.Forms.Label
+    Friend WithEvents lblTotalCurrentGoodwill As System.Windows.Forms.Label
+    Friend WithEvents lblGoodwillWrittenOff As System.Windows.Forms.Label
+    Friend WithEvents lblGoodwillAmortised As System.Windows.Forms.Label
+    Friend WithEvents lblPreviousGoodwill As System.Windows.Forms.Label
+    Friend WithEvents lblPreviousClosingRate As System.Windows.Forms.Label
+    Friend WithEvents numPreviousClosingDesc As DrateTix.FMerge_TextBox
+    Friend WithEvents numPreviousClosingCode As DrateTix.FMerge_TextBox
+    Friend WithEvents lblCurrentClosingRate As System.Windows.Forms.Label
+    Friend WithEvents numCurrentClosingDesc As DrateTix.FMerge_TextBox
+    Friend WithEvents numCurrentClosingCode As DrateTix.FMerge_TextBox
+    Friend WithEvents lblDescription As System.Windows.Forms.Label
+
 End Class

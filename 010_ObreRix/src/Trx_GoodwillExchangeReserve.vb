@@ -55,7 +55,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
 #Region " Toolbar "
 
     ' Toolbar Save And Close Button
-    Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click()
+    Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
 
         Dim process As Boolean
         ' numExchangeRate and chkDefault are new controls that are never placed on the form.
@@ -144,7 +144,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
     End Sub
 
     'Toolbar Save And New Button...
-    Private Sub tlbBsForm_ToolBarbtnSaveNNew_Click()
+    Private Sub tlbBsForm_ToolBarbtnSaveNNew_Click() Handles tlbBsForm.ToolBarbtnSaveNNew_Click
 
         Dim process As Boolean
         ' As in Save and Close, the exchange rate and default box passed to the save are always
@@ -263,7 +263,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
     End Sub
 
     'Toolbar Closess Event..
-    Private Sub tlbBsForm_ToolBarbtnClose_Click()
+    Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
 
         ' iClickTime is 1 only while this handler runs and goes back to 0 at its end.
         iClickTime = 1
@@ -283,7 +283,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
     End Sub
 
     'Toolbar Navigate Up Event
-    Private Sub tlbBsForm_ToolBarbtnUp_Click()
+    Private Sub tlbBsForm_ToolBarbtnUp_Click() Handles tlbBsForm.ToolBarbtnUp_Click
 
         Dim process As Boolean
         Dim numExchangeRate As New DrateTix.FMerge_NumberBox
@@ -403,7 +403,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
 
 
     'Toolbar Navigate Down Event...
-    Private Sub tlbBsForm_ToolBarbtnDown_Click()
+    Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click
 
         Dim process As Boolean
         Dim numExchangeRate As New DrateTix.FMerge_NumberBox

@@ -25,7 +25,7 @@ Partial Public Class Trx_GoodwillScheduleMain
          ' Only this handler skips form load. The three NCI handlers below still run while
          ' controls are being filled.
          If blnFormLoad Then Exit Sub
-         mblnDirty = Modified
+         mblnDirty = Modified.Yes
          Dim dblTotal As Double = 0
          Dim dblWriteOff As Double = 0
          Dim dblReserve As Double = 0
@@ -117,7 +117,7 @@ Partial Public Class Trx_GoodwillScheduleMain
    ''' hold, whether it was computed or typed.
    ''' </summary>
    Private Sub pf_OCITotal()
-      mblnDirty = Modified
+      mblnDirty = Modified.Yes
 
       Dim dblTotal As Double = 0
       Dim dblOCITaxTotal As Double = 0

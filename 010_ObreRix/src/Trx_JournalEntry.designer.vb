@@ -593,4 +593,21 @@ Partial Class Trx_JournalEntry
         Me.ResumeLayout(False)
 
     End Sub
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents lblTotal As System.Windows.Forms.Label
+    Friend WithEvents lblNoteDate As System.Windows.Forms.Label
+    Friend WithEvents lblNoteJournalNo As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents lblDate As System.Windows.Forms.Label
+    Friend WithEvents lblJournalNo As System.Windows.Forms.Label
+    Friend WithEvents lblJournalLine As System.Windows.Forms.Label
+    Friend WithEvents lblJournal As System.Windows.Forms.Label
+    Friend WithEvents lblGroup As System.Windows.Forms.Label
+    Friend WithEvents lblEntity As System.Windows.Forms.Label
+    Friend WithEvents lblRemarks As System.Windows.Forms.Label
+    Friend WithEvents lblBalance As System.Windows.Forms.Label
+    Friend WithEvents lblAggregateCode As System.Windows.Forms.Label
+    Friend WithEvents lblAggregateCode2 As System.Windows.Forms.Label
+
 End Class

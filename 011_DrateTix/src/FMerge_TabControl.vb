@@ -13,4 +13,9 @@ Public Class FMerge_TabControl
         MyClass.New()
         If container IsNot Nothing Then container.Add(Me)
     End Sub
+
+    ''' <summary>
+    ''' The toolbar a screen ties to its tabs; the designers leave it unset.
+    ''' </summary>
+    Public Property ToolBar As FMerge_Toolbar
 End Class

@@ -7,7 +7,7 @@ Partial Public Class clsExport
     ''' Fills the caller's dataset into the table named sTblName. Errors reach the caller, and
     ''' the connection is closed either way.
     ''' </summary>
-    Public Sub ExecuteDataset(ByVal strSql As String, ByVal sTblName As String, ByRef ds As DataSet)
+    Public Sub ExecuteDataset(ByVal strSql As String, ByVal sTblName As String, ByRef ds As DataSet, ByVal ParamArray prmValues() As SqlParameter)
         Dim cmd As New SqlCommand
         Dim cn As New SqlConnection(clsConnection.strConnection)
         Dim da As New SqlDataAdapter
@@ -18,6 +18,7 @@ Partial Public Class clsExport
 
             cmd.CommandText = strSql
             cmd.CommandType = CommandType.Text
+            cmd.Parameters.AddRange(prmValues)
 
 
             da = New SqlDataAdapter(cmd)

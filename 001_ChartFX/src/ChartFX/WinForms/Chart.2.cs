@@ -486,7 +486,7 @@ namespace ChartFX.WinForms
 			this.globalAttributes.ActivateCurrentGallery(false);
 			if (this.extensions != null)
 			{
-				this.extensions.SetChart(null);
+				this.extensions.AttachToChart(null);
 			}
 		}
 
@@ -495,7 +495,7 @@ namespace ChartFX.WinForms
 			this.internalFlags &= ~ChartFlags.Serializing;
 			if (this.extensions != null)
 			{
-				this.extensions.SetChart(this);
+				this.extensions.AttachToChart(this);
 			}
 			this.globalAttributes.ActivateCurrentGallery(true);
 		}

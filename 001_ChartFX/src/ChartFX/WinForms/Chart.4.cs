@@ -100,7 +100,7 @@ namespace ChartFX.WinForms
                     object[] array = new object[extensions.Count];
 
                     extensions.CopyTo(array, 0);
-                    extensions.a(false);
+                    extensions.ClearLists(false);
                     foreach (object ex in array)
                     {
                         IDisposable obj = ex as IDisposable;
@@ -109,7 +109,7 @@ namespace ChartFX.WinForms
                     }
                 }
                 else
-                    extensions.a(true);
+                    extensions.ClearLists(true);
                 extensions = null;
             }
             if ((flags & ChartDefaults.k) != 0)
@@ -293,7 +293,7 @@ namespace ChartFX.WinForms
                 // A zero result means the hints did not map to a built-in gallery, so the
                 // extensions are asked, and they may also supply a 3D index.
                 if (gallery == 0)
-                    gallery = extensions.a(hints, out index3D);
+                    gallery = extensions.FindGalleryIndex(hints, out index3D);
                 // Change warnings are switched off only around the activation, so they are not
                 // raised while the gallery is being applied from these attributes.
                 this.globalAttributes.WarnOfGalleryChange = false;
@@ -392,7 +392,7 @@ namespace ChartFX.WinForms
             {
                 flags |= Internal.RepaintFlags.Invalidate;
             }
-            ChartLayout layout = of;
+            ChartLayout layout = chartLayout;
             // Requests are only accumulated here, so several calls before the next paint merge
             // into one pending set.
             layout.m_pendingUpdates |= flags;
@@ -427,16 +427,16 @@ namespace ChartFX.WinForms
 
             // In horizontal charts the x and y roles are exchanged, so each point's coordinates
             // are swapped first.
-            if (of.m_bHorizontal)
+            if (chartLayout.m_bHorizontal)
             {
                 ChartUtilities.a(ref x1, ref y1);
                 ChartUtilities.a(ref x2, ref y2);
             }
             // The corners are ordered so that x1/x2 and y1/y2 follow the direction of the axes;
             // the comparison is reversed in horizontal mode.
-            if (of.m_bHorizontal ? x1 < x2 : x1 > x2)
+            if (chartLayout.m_bHorizontal ? x1 < x2 : x1 > x2)
                 ChartUtilities.a(ref x1, ref x2);
-            if (of.m_bHorizontal ? y1 < y2 : y1 > y2)
+            if (chartLayout.m_bHorizontal ? y1 < y2 : y1 > y2)
                 ChartUtilities.a(ref y1, ref y2);
 
             // All the axis zooms are grouped in one update, so the chart redraws once at EndUpdate
@@ -452,7 +452,7 @@ namespace ChartFX.WinForms
                     value2 = axis.PixelToValue(x2);
                     // For category axes with no X data and no dates, the two ends are passed
                     // through AngleMath helpers before zooming, one helper for each end.
-                    if (!of.m_bUseXData && !axis.LabelsFormat.IsDateTime)
+                    if (!chartLayout.m_bUseXData && !axis.LabelsFormat.IsDateTime)
                     {
                         value1 = AngleMath.c(value1);
                         value2 = AngleMath.d(value2);

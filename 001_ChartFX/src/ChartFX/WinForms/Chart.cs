@@ -41,6 +41,7 @@ namespace ChartFX.WinForms
 		private DataValues activeDataValues;
 		private DataSourceSettings dataSourceConfig;
 		private Margins chartMargins;
+		private ChartLayout chartLayout;
 		private ChartStyles extraStyles;
 		private AllowChanges allowChanges;
 		private SmoothFlags smoothing;
@@ -447,7 +448,7 @@ namespace ChartFX.WinForms
 					args[2] = chartLayout.IsPrinting;
 					args[3] = chartLayout.m_nLogX;
 					args[4] = chartLayout.m_nLogY;
-					extensions.a (ExtensionKind.PaintX, IPaintXMethod.PaintBackground, args);
+					extensions.InvokeExtensionMethod (ExtensionKind.PaintX, IPaintXMethod.PaintBackground, args);
 				}
 				if (((int)paint & 8) != 0 && frame.FullBorder)
 				{

@@ -387,7 +387,7 @@ namespace ChartFX.WinForms
 
 			if (this.core.ShouldSerializeExtensions())
 			{
-				if (this.core.Extensions.a(ExtensionKind.WinForms, IMouseXMethod.MouseDown, new object[] { e }))
+				if (this.core.Extensions.InvokeExtensionMethod(ExtensionKind.WinForms, IMouseXMethod.MouseDown, new object[] { e }))
 					return;
 			}
 
@@ -438,7 +438,7 @@ namespace ChartFX.WinForms
 
 			if (this.core.ShouldSerializeExtensions())
 			{
-				if (this.core.Extensions.a(ExtensionKind.WinForms, IMouseXMethod.MouseUp, new object[] { e }))
+				if (this.core.Extensions.InvokeExtensionMethod(ExtensionKind.WinForms, IMouseXMethod.MouseUp, new object[] { e }))
 					return;
 			}
 
@@ -481,7 +481,7 @@ namespace ChartFX.WinForms
 			base.OnMouseMove (e);
 			if (this.core.ShouldSerializeExtensions())
 			{
-				if (this.core.Extensions.a(ExtensionKind.WinForms, IMouseXMethod.MouseMove, new object[] { e }))
+				if (this.core.Extensions.InvokeExtensionMethod(ExtensionKind.WinForms, IMouseXMethod.MouseMove, new object[] { e }))
 				{
 					this.suspendToolTip = true;
 					return;

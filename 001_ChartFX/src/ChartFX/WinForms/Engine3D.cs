@@ -2274,7 +2274,7 @@ namespace ChartFX.WinForms
                     path.AddArc(bounds.Left, bounds.Top, bounds.Width, bounds.Height, from, to - from);
                     path.AddArc(bottom.Left, bottom.Top, bottom.Width, bottom.Height, to, from - to);
                     path.CloseFigure();
-                    path.FillMode = FillMode.Winding;
+                    path.FillMode = System.Drawing.Drawing2D.FillMode.Winding;
                     g.FillPath(wallBrush, path);
                     if ((flags & Flag3D.InternalBorder) == 0)
                     {

@@ -411,7 +411,7 @@ namespace ChartFX.WinForms
 			// return the index to use.
 			if ( (int)gallery > 20)
 			{
-				galleryType = this.chart.Extensions.a( (int)gallery, out galleryIndex);
+				galleryType = this.chart.Extensions.FindGalleryType( (int)gallery, out galleryIndex);
 			}
 			else
 			{

@@ -389,7 +389,7 @@ namespace ChartFX.WinForms
 			if (this.ud.ShouldSerializeExtensions())
 			{
 				ExtensionCollection ex = this.ud.Extensions;
-				ex.a(PaintExtension, IPaintXMethod.PaintBefore, new object[] { this.m_gx, (Rectangle)this.m_scaleInfo.m_rcControl, this.m_scaleInfo.IsPrinting, this.m_scaleInfo.m_nLogX, this.m_scaleInfo.m_nLogY });
+				ex.InvokeExtensionMethod(PaintExtension, IPaintXMethod.PaintBefore, new object[] { this.m_gx, (Rectangle)this.m_scaleInfo.m_rcControl, this.m_scaleInfo.IsPrinting, this.m_scaleInfo.m_nLogX, this.m_scaleInfo.m_nLogY });
 			}
 			return ap;
 		}
@@ -411,7 +411,7 @@ namespace ChartFX.WinForms
 			if (this.ud.ShouldSerializeExtensions())
 			{
 				ExtensionCollection ex = this.ud.Extensions;
-				ex.a(PaintExtension, IPaintXMethod.PaintAfter, new object[] { this.m_gx, (Rectangle)this.m_scaleInfo.m_rcControl, this.m_scaleInfo.IsPrinting, this.m_scaleInfo.m_nLogX, this.m_scaleInfo.m_nLogY });
+				ex.InvokeExtensionMethod(PaintExtension, IPaintXMethod.PaintAfter, new object[] { this.m_gx, (Rectangle)this.m_scaleInfo.m_rcControl, this.m_scaleInfo.IsPrinting, this.m_scaleInfo.m_nLogX, this.m_scaleInfo.m_nLogY });
 			}
 		}
 

@@ -230,11 +230,12 @@ namespace ChartFX.WinForms
         Flat = 2,
         Internal = 3,
     }
+    // The slot of each kind in ExtensionCollection's type lists: 1 IPaintX, 2 IMouseX, 3 IKeyboardX.
     public enum ExtensionKind
     {
-        Keyboard = 0,
         PaintX = 1,
         WinForms = 2,
+        Keyboard = 3,
     }
     [System.Flags]
     public enum Face
@@ -463,6 +464,7 @@ namespace ChartFX.WinForms
         No = 1,
         Normal = 2,
         Stacked100 = 3,
+        False = No,
     }
     public enum Theme
     {

@@ -343,7 +343,7 @@ namespace ChartFX.WinForms
 		{
 			// When a keyboard extension handles the focus change, the GotFocus event is not
 			// raised.
-			if (extensions != null && extensions.OnMethod(ExtensionKind.Keyboard, IKeyboardXMethod.SetFocus, new object[] { true }))
+			if (extensions != null && extensions.InvokeExtensionMethod(ExtensionKind.Keyboard, IKeyboardXMethod.SetFocus, new object[] { true }))
 				return;
 
 			base.OnGotFocus(e);
@@ -357,7 +357,7 @@ namespace ChartFX.WinForms
 		{
 			// When a keyboard extension handles the focus change, the LostFocus event is not
 			// raised.
-			if (extensions != null && extensions.OnMethod(ExtensionKind.Keyboard, IKeyboardXMethod.SetFocus, new object[] { false }))
+			if (extensions != null && extensions.InvokeExtensionMethod(ExtensionKind.Keyboard, IKeyboardXMethod.SetFocus, new object[] { false }))
 				return;
 
 			base.OnLostFocus(e);
@@ -391,7 +391,7 @@ namespace ChartFX.WinForms
 		{
 			// An extension that handles the key consumes it completely, and the KeyDown event is
 			// not raised.
-			if (extensions != null && extensions.OnMethod(ExtensionKind.Keyboard, IKeyboardXMethod.KeyDown, new object[] { e }))
+			if (extensions != null && extensions.InvokeExtensionMethod(ExtensionKind.Keyboard, IKeyboardXMethod.KeyDown, new object[] { e }))
 				return;
 
 			base.OnKeyDown(e);
@@ -467,7 +467,7 @@ namespace ChartFX.WinForms
 		/// <param name="e">A <see cref="KeyEventArgs"/> that contains the event data.</param>
 		protected override void OnKeyUp(KeyEventArgs e)
 		{
-			if (extensions != null && extensions.OnMethod(ExtensionKind.Keyboard, IKeyboardXMethod.KeyUp, new object[] { e }))
+			if (extensions != null && extensions.InvokeExtensionMethod(ExtensionKind.Keyboard, IKeyboardXMethod.KeyUp, new object[] { e }))
 				return;
 
 			base.OnKeyUp(e);

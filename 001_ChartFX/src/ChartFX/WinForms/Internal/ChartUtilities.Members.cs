@@ -338,6 +338,11 @@ namespace ChartFX.WinForms
 			return new Pen(color);
 		}
 
+		public static Pen CreatePen(Brush brush)
+		{
+			return new Pen(brush);
+		}
+
 		/// <summary>A copy of the pen the caller may dispose.</summary>
 		public static Pen ClonePen(Pen pen)
 		{

@@ -433,7 +433,7 @@ namespace ChartFX.WinForms.Internal.UI
             }
             else
             {
-                igt = chart.Extensions.GetGalleryType((int) gallery, out ig);
+                igt = chart.Extensions.FindGalleryType((int) gallery, out ig);
             }
             properties = igt.GetProperties(ig);
         }
