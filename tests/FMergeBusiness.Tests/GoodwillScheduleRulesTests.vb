@@ -67,6 +67,15 @@ Public Class GoodwillScheduleRulesTests
     End Sub
 
     <Fact>
+    Public Sub ExchangeJournalIsNotGeneratedWithoutAGoodwillAccount()
+        Dim ep As New ErrorProvider
+        Dim cboGoodwill As New FMerge_LookUp
+
+        Assert.False(New clsTrxGoodwillExchangeReserve().gf_Validate(ep, cboGoodwill))
+        Assert.Equal(clsError.resourcesError.GetString("NoLevelFourCOA"), ep.GetError(cboGoodwill))
+    End Sub
+
+    <Fact>
     Public Sub TrialBalanceLineWithAnAmountNeedsAnAccount()
         Dim dgTB As FMerge_DataGridViewEntry = NewAcquisitionGrid(New Object() {"", "", 100, 0, 1, False, False})
         dgTB.Columns.Add("Forex_Debit", "Forex_Debit")
