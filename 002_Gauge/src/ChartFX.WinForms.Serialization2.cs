@@ -102,7 +102,7 @@ internal sealed class PersistReader : PersistBase, IPersistBase
 		}
 	}
 
-	bool IPersistBase.Serialize(string name, ref string v, string def)
+	public bool Serialize(string name, ref string v, string def)
 	{
 		try
 		{
@@ -116,7 +116,7 @@ internal sealed class PersistReader : PersistBase, IPersistBase
 		}
 	}
 
-	bool IPersistBase.Serialize(string name, ref Gdi.Color v, Gdi.Color def)
+	public bool Serialize(string name, ref Gdi.Color v, Gdi.Color def)
 	{
 		try
 		{
@@ -131,7 +131,7 @@ internal sealed class PersistReader : PersistBase, IPersistBase
 		}
 	}
 
-	bool IPersistBase.Serialize(string name, ref Gdi.Image v, ObjFlags flags)
+	public bool Serialize(string name, ref Gdi.Image v, ObjFlags flags)
 	{
 		v = (Gdi.Image)Serialize(name, v, "System.Drawing.Image", flags);
 		return true;
@@ -139,18 +139,18 @@ internal sealed class PersistReader : PersistBase, IPersistBase
 
 	public bool Serialize(string name, ref Gdi.Color v)
 	{
-		return ((IPersistBase)this).Serialize(name,ref v, Gdi.Color.Empty);
+		return this.Serialize(name,ref v, Gdi.Color.Empty);
 	}
 
 	bool IPersistBase.Serialize(string name, ref string v)
 	{
-		return ((IPersistBase)this).Serialize(name, ref v, (string)null);
+		return this.Serialize(name, ref v, (string)null);
 	}
 
 
 	bool IPersistBase.Serialize(string name, ref Gdi.Image v)
 	{
-		return ((IPersistBase)this).Serialize(name, ref v, (ObjFlags)0);
+		return this.Serialize(name, ref v, (ObjFlags)0);
 	}
 
 	public object SerializeAsFont(string name, object o, ObjFlags flags)
@@ -211,15 +211,33 @@ internal sealed class PersistReader : PersistBase, IPersistBase
 
 	bool IPersistBase.Start(object v,
 							string name,
-							PersFlags flags,
-							EventHandler cd)
+							PersFlags flags)
 	{
-		return Start(v, name, flags, cd);
+		return Start(v, name, flags, null);
 	}
  
-	void IPersistBase.End()
+	void IDisposable.Dispose()
 	{
 		End();
+	}
+
+	bool IPersistBase.Serialize(string name, ref Gdi.Point v)
+	{
+		try
+		{
+			v = (Gdi.Point)info.GetValue(name, typeof(Gdi.Point));
+			return true;
+		}
+		catch(System.Runtime.Serialization.SerializationException)
+		{
+			return false;
+		}
+	}
+
+	bool IPersistBase.Serialize(string name, ref Gdi.Font v)
+	{
+		v = (Gdi.Font)SerializeAsFont(name, v, (ObjFlags)0);
+		return true;
 	}
 
 	#endregion Methods 
@@ -236,11 +254,6 @@ internal sealed class PersistReader : PersistBase, IPersistBase
 		get { return Flags; }
 		set { Flags = value; }
 	}
-	int IPersistBase.FileMask
-	{
-		get { return FileMask; }
-		set { FileMask = value; }
-	}
 	int IPersistBase.FileVersion
 	{
 		get { return FileVersion; }
@@ -251,7 +264,7 @@ internal sealed class PersistReader : PersistBase, IPersistBase
 		get { return Culture; }
 		set { Culture = value; }
 	}
-	EventHandler IPersistBase.CreateDelegate
+	EventHandler IPersistBase.CreateObjectDelegate
 	{
 		get { return CreateDelegate; }
 		set { CreateDelegate = value; }

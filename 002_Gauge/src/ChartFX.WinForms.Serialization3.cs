@@ -64,7 +64,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 		return true;
 	}
 
-	bool IPersistBase.Serialize(string name, ref string v, string def)
+	public bool Serialize(string name, ref string v, string def)
 	{
 		byte i;
 		if(v!=null)
@@ -80,7 +80,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 		return true;
 	}
 
-	bool IPersistBase.Serialize(string name, ref Gdi.Color v, Gdi.Color def)
+	public bool Serialize(string name, ref Gdi.Color v, Gdi.Color def)
 	{
 		// Colors take a fixed layout: -2 for empty, a KnownColor value for system colors, or -1
 		// followed by A, R, G, B bytes.
@@ -103,7 +103,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 		return true;
 	}
 
-	bool IPersistBase.Serialize(string name, ref Gdi.Image v, ObjFlags flags)
+	public bool Serialize(string name, ref Gdi.Image v, ObjFlags flags)
 	{
 		if(v!=null)
 		{
@@ -133,18 +133,18 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 
 	public bool Serialize(string name, ref Gdi.Color v)
 	{
-		return ((IPersistBase)this).Serialize(name,ref v, Gdi.Color.Empty);
+		return this.Serialize(name,ref v, Gdi.Color.Empty);
 	}
 
 	bool IPersistBase.Serialize(string name, ref string v)
 	{
-		return ((IPersistBase)this).Serialize(name, ref v, (string)null);
+		return this.Serialize(name, ref v, (string)null);
 	}
 
 
 	bool IPersistBase.Serialize(string name, ref Gdi.Image v)
 	{
-		return ((IPersistBase)this).Serialize(name, ref v, (ObjFlags)0);
+		return this.Serialize(name, ref v, (ObjFlags)0);
 	}
 
 	public object SerializeAsFont(string name, object o, ObjFlags flags)
@@ -165,7 +165,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 			i = 1;
 			size = f.SizeInPoints;
 			((IPersistBase)this).Serialize(name,ref i, 1);//serialize as simple data
-			((IPersistBase)this).Serialize(name,ref fam, null);
+			this.Serialize(name,ref fam, null);
 			((IPersistBase)this).Serialize(name,ref size, 8);
 			WriteEnum(name, fs, Gdi.FontStyle.Regular);
 		}
@@ -331,7 +331,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 				if(ib != null)
 				{
 					int[] index;
-					ib.EnumaratedItemToIndex(item, out index, out o);
+					ib.EnumeratedItemToIndex(item, out index, out o);
 					if(index != null)
 						Serialize(null, index, null, ObjFlags.PersistValueType);
 					
@@ -487,7 +487,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 					// serialize Color as value type
 					Gdi.Color tmpcolor = (Gdi.Color)v;
 					bw.Write((byte)1);
-					((IPersistBase)this).Serialize(name, ref tmpcolor, Gdi.Color.Empty);
+					this.Serialize(name, ref tmpcolor, Gdi.Color.Empty);
 				}
 				else
 				{
@@ -605,6 +605,29 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 		CloseElement();
 	}
 
+	bool IPersistBase.Start(object master, string name, PersFlags flags)
+	{
+		return Start(master, name, flags, null);
+	}
+
+	void IDisposable.Dispose()
+	{
+		End();
+	}
+
+	bool IPersistBase.Serialize(string name, ref Gdi.Point v)
+	{
+		bw.Write(v.X);
+		bw.Write(v.Y);
+		return true;
+	}
+
+	bool IPersistBase.Serialize(string name, ref Gdi.Font v)
+	{
+		SerializeAsFont(name, v, (ObjFlags)0);
+		return true;
+	}
+
 
 	#endregion Methods 
 
@@ -620,11 +643,6 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 		get { return Flags; }
 		set { Flags = value; }
 	}
-	int IPersistBase.FileMask
-	{
-		get { return FileMask; }
-		set { FileMask = value; }
-	}
 	int IPersistBase.FileVersion
 	{
 		get { return FileVersion; }
@@ -635,7 +653,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 		get { return Culture; }
 		set { Culture = value; }
 	}
-	EventHandler IPersistBase.CreateDelegate
+	EventHandler IPersistBase.CreateObjectDelegate
 	{
 		get { return CreateDelegate; }
 		set { CreateDelegate = value; }

@@ -126,11 +126,11 @@ internal class DesignerUtilities
 	/// Gets the version of the Framework type.
 	/// </summary>
 	/// <returns></returns>
-	public static BackgroundLayoutFlags GetRuntimeVersionKind()
+	public static RuntimeVersionKind GetRuntimeVersionKind()
 	{
 		// Any runtime version other than major 1 maps to fx20.
-		if	(Environment.Version.Major == 1)	return BackgroundLayoutFlags.fx11;	else
-											return BackgroundLayoutFlags.fx20;	
+		if	(Environment.Version.Major == 1)	return RuntimeVersionKind.fx11;	else
+											return RuntimeVersionKind.fx20;	
 	}
 
 	/// <summary>
@@ -546,6 +546,14 @@ internal class DesignerUtilities
 		Type[] result = type.FindInterfaces(filter, interfaceName);
 
 		return result;
+	}
+
+	/// <summary>
+	/// Divides as floats, so that a ratio of two pixel counts keeps its fraction: 150 by 500 gives 0.3.
+	/// </summary>
+	public static float Divide(int dividend, int divisor)
+	{
+		return (float)dividend / divisor;
 	}
 
 	#endregion

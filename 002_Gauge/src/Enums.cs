@@ -11,6 +11,10 @@ internal enum RoundingMode
 {
     Floor = 0,
     Ceiling = 1,
+    /// <summary>
+    /// Rounding to significant digits stops at a value equal to the bound instead of passing it.
+    /// </summary>
+    Inclusive = 2,
 }
 
 internal enum Alignment
@@ -393,4 +397,9 @@ internal enum PaletteKind
     Palette17 = 17,
     Palette18 = 18,
     Palette19 = 19,
+    /// <summary>
+    /// The palette colours that elements take by what they are, apart from the numbered palettes.
+    /// </summary>
+    RadialCap = 20,
+    Tertiary = 21,
 }

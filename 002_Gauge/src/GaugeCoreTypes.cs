@@ -7,22 +7,11 @@ internal sealed class BindableMember { }
 internal sealed class BindingReference { }
 internal sealed class ClipContext { }
 internal sealed class ClipSource { }
-internal class ContainerNode { }
-internal abstract class ElementBase
-{
-    protected abstract void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics);
-
-    /// <summary>Frees what the element holds for drawing; an element holding nothing has nothing to free.</summary>
-    public virtual void Release()
-    {
-    }
-}
 internal sealed class FillSettings { }
 internal sealed class GaugeCache { }
 internal sealed class LayoutItem { }
 internal sealed class NodeInfo { }
 internal sealed class StrokeSettings { }
-internal struct Offset { }
 internal static class MarkerShapes
 {
     internal enum Shape { }
@@ -32,25 +21,20 @@ namespace ChartFX.WinForms.Gauge
 {
     internal sealed class GaugeFont { }
     internal sealed class BarBorder { }
-    internal sealed class RadialScale { }
-    internal enum StripFillType { }
 }
 
 namespace ChartFX.WinForms.Gauge.VectorialEngine
 {
     internal enum AdobeBlendingMode { }
-    internal enum MaskTypes { }
 }
 
 namespace ChartFX.WinForms.Gauge.Customization
 {
-    internal enum Orientation { }
     internal enum FillerCoverage { }
     internal interface IMetaDataBorder { }
 }
 
 namespace ChartFX.WinForms.Gauge.Primitives
 {
-    internal interface IColorable { }
     internal interface ILabeledElement { }
 }

@@ -76,12 +76,12 @@ internal sealed class HitBounds
 		float single = -1f;
 		switch (dimension)
 		{
-			case Dimension.b:
+			case Dimension.Width:
 			{
 				single = rect.Width;
 				break;
 			}
-			case Dimension.c:
+			case Dimension.Height:
 			{
 				single = rect.Height;
 				break;
@@ -103,12 +103,12 @@ internal sealed class HitBounds
 
 	public float WidthLoss(RectangleF rect)
 	{
-		return this.Loss(rect, Dimension.b);
+		return this.Loss(rect, Dimension.Width);
 	}
 
 	public float HeightLoss(RectangleF rect)
 	{
-		return this.Loss(rect, Dimension.c);
+		return this.Loss(rect, Dimension.Height);
 	}
 
 	/// <summary>
@@ -197,22 +197,22 @@ internal sealed class HitBounds
 			return current;
 		}
 		HitBounds.RegionCollector collector = new HitBounds.RegionCollector();
-		if ((dimension & Dimension.c) != 0 && area.Y + area.Height < current.Y + current.Height)
+		if ((dimension & Dimension.Height) != 0 && area.Y + area.Height < current.Y + current.Height)
 		{
 			RectangleF below = new RectangleF(new PointF(current.X, area.Y + area.Height), new SizeF(current.Width, current.Y + current.Height - (area.Y + area.Height)));
 			collector.Add(below);
 		}
-		if ((dimension & Dimension.b) != 0 && area.X + area.Width < current.X + current.Width)
+		if ((dimension & Dimension.Width) != 0 && area.X + area.Width < current.X + current.Width)
 		{
 			RectangleF right = new RectangleF(new PointF(area.X + area.Width, current.Y), new SizeF(current.X + current.Width - (area.X + area.Width), current.Height));
 			collector.Add(right);
 		}
-		if ((dimension & Dimension.c) != 0 && area.Y > current.Y)
+		if ((dimension & Dimension.Height) != 0 && area.Y > current.Y)
 		{
 			RectangleF above = new RectangleF(new PointF(current.X, current.Y), new SizeF(current.Width, area.Y - current.Y));
 			collector.Add(above);
 		}
-		if ((dimension & Dimension.b) != 0 && area.X > current.X)
+		if ((dimension & Dimension.Width) != 0 && area.X > current.X)
 		{
 			RectangleF left = new RectangleF(new PointF(current.X, current.Y), new SizeF(area.X - current.X, current.Height));
 			collector.Add(left);
@@ -252,15 +252,15 @@ internal sealed class HitBounds
 			float single = -1f;
 			switch (dimension)
 			{
-				case Dimension.b:
-				case Dimension.c:
+				case Dimension.Width:
+				case Dimension.Height:
 				{
 					single = HitBounds.Measure(rect, dimension);
 					break;
 				}
-				case Dimension.d:
+				case Dimension.Both:
 				{
-					single = Math.Max(HitBounds.Measure(rect, Dimension.b), HitBounds.Measure(rect, Dimension.c));
+					single = Math.Max(HitBounds.Measure(rect, Dimension.Width), HitBounds.Measure(rect, Dimension.Height));
 					break;
 				}
 			}

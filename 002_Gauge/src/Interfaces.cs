@@ -8,6 +8,10 @@ internal interface IDigitalAdapter
 {
     bool Supports(char character);
     ChartFX.WinForms.Gauge.CharacterSets SupportedCharacters { get; }
+    bool TreatAsSeparator(char character);
+    ContainerNode GetSeparator(char character);
+    ContainerNode GetDigit(char character);
+    float CharacterHeight();
 }
 
 /// <summary>
@@ -188,8 +192,8 @@ internal interface IFileProvider
 
 internal interface IColorMap : ChartFX.WinForms.Gauge.Primitives.IColorable
 {
-    Color[] Colors { get; }
-    ChartFX.WinForms.Gauge.VectorialEngine.MaskTypes[] Masks { get; }
+    Color[] GetDefinedLinks();
+    ChartFX.WinForms.Gauge.VectorialEngine.MaskTypes[] GetDefinedMasks();
 }
 
 internal interface ITextInfo

@@ -27,12 +27,12 @@ internal class MaskedElement : ElementBase, IMaskable
 	private PathHitTarget[] children;
 
 	public MaskedElement(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color, ElementModel containerSizeInfo, Orientation2 nInnerState)
-		: this(target, color, containerSizeInfo, nInnerState, Alignment.a)
+		: this(target, color, containerSizeInfo, nInnerState, Alignment.Near)
 	{
 	}
 
 	public MaskedElement(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color, ElementModel containerSizeInfo)
-		: this(target, color, containerSizeInfo, Orientation2.a)
+		: this(target, color, containerSizeInfo, Orientation2.Horizontal)
 	{
 	}
 
@@ -65,7 +65,7 @@ internal class MaskedElement : ElementBase, IMaskable
 
 	public void SetMask(MaskTypes mType, bool bValue)
 	{
-		this.maskState.b(mType, bValue);
+		this.maskState.SetMaskDataShowState(mType, bValue);
 	}
 
 	void IMaskable.a(MaskTypes mType, bool bValue)
@@ -75,7 +75,7 @@ internal class MaskedElement : ElementBase, IMaskable
 
 	public void ApplyMask(MaskTypes mType, bool bValue)
 	{
-		this.maskState.b(mType, bValue);
+		this.maskState.SetMaskDataShowState(mType, bValue);
 	}
 
 	void IMaskable.b(MaskTypes mType, bool bValue)
@@ -243,15 +243,15 @@ internal class MaskedElement : ElementBase, IMaskable
 		if (this.color is IColorMap)
 		{
 			IColorMap colorModel = (IColorMap)this.color;
-			for (int i = 0; i < colorModel.b().Length; i++)
+			for (int i = 0; i < colorModel.GetDefinedMasks().Length; i++)
 			{
-				Mask[] vectorialLayerMask = this.GetMaskState().b(colorModel.b()[i]);
-				this.ApplyColor(vectorialLayerMask, colorModel.a()[i]);
+				Mask[] vectorialLayerMask = this.GetMaskState().GetMaskData(colorModel.GetDefinedMasks()[i]);
+				this.ApplyColor(vectorialLayerMask, colorModel.GetDefinedLinks()[i]);
 			}
 		}
 		else
 		{
-			this.ApplyColor(this.GetMaskState().b(MaskTypes.Color), this.color.AppliedColor);
+			this.ApplyColor(this.GetMaskState().GetMaskData(MaskTypes.Color), this.color.AppliedColor);
 		}
 
 		if (this.clipper != null)

@@ -44,9 +44,9 @@ internal class OutlineBuilder
 			GraphicsPath graphicsPath1 = null;
 			// In this clip mode the outline becomes a plain rectangle: the clip bounds intersected
 			// with the mask bounds. If they do not overlap the rectangle is empty.
-			if (vectorialLayer.s() != null && vectorialLayer.s().b() == ClipMode.a)
+			if (vectorialLayer.GetClipper() != null && vectorialLayer.GetClipper().b() == ClipMode.Intersect)
 			{
-				RectangleF bounds = vectorialLayer.s().a().GetBounds();
+				RectangleF bounds = vectorialLayer.GetClipper().a().GetBounds();
 				RectangleF rectangleF = masks[0].GetBounds();
 				bounds.Intersect(rectangleF);
 				graphicsPath1 = new GraphicsPath();
@@ -83,48 +83,48 @@ internal class OutlineBuilder
 		/// </summary>
 		private float Inset()
 		{
-			return this.inner.a() * this.factor;
+			return this.inner.Thickness * this.factor;
 		}
 
-		float IRegion.a()
+		float IRegion.Thickness
 		{
 			// Both sides are inset, so width 100 with inset 10 becomes 80.
-			return this.inner.a() - this.Inset() * 2f;
+			get { return this.inner.Thickness - this.Inset() * 2f; }
 		}
 
-		float IRegion.c()
+		float IRegion.End
 		{
-			return this.inner.c() - this.Inset();
+			get { return this.inner.End - this.Inset(); }
 		}
 
-		float IRegion.b()
+		float IRegion.Start
 		{
-			return this.inner.b() + this.Inset();
+			get { return this.inner.Start + this.Inset(); }
 		}
 
-		bool IRegion.d()
+		bool IRegion.IsInverted
 		{
-			return this.inner.d();
+			get { return this.inner.IsInverted; }
 		}
 
-		bool IRegion.e()
+		bool IRegion.IsVisible
 		{
-			return this.inner.e();
+			get { return this.inner.IsVisible; }
 		}
 
-		Orientation2 IRegion.g()
+		Orientation2 IRegion.Orientation
 		{
-			return this.inner.g();
+			get { return this.inner.Orientation; }
 		}
 
-		bool IRegion.h()
+		bool IRegion.IsClosed
 		{
-			return this.inner.h();
+			get { return this.inner.IsClosed; }
 		}
 
-		FillerCoverage IRegion.f()
+		FillerCoverage IRegion.Coverage
 		{
-			return this.inner.f();
+			get { return this.inner.Coverage; }
 		}
 
 		public ScaledGeometry(float value, IRegion g)

@@ -52,7 +52,7 @@ internal sealed class SerializationHelper
 	{
 		if ( createDelegate != null )
 		{
-			CreateSerializedObjectEventArgs args = new CreateSerializedObjectEventArgs( type );
+			CreateSerializedObjectEventArgs args = new CreateSerializedObjectEventArgs( type, type.Assembly );
 			createDelegate.Invoke( null, args );
 			object result = args.Object;
 			if ( result != null )
@@ -237,26 +237,26 @@ internal sealed class NullPersist : IPersistBase
 		return true;
 	}
 
-	bool IPersistBase.Serialize( string name, ref string value, string defaultValue )
+	public bool Serialize( string name, ref string value, string defaultValue )
 	{
 		value = defaultValue;
 		return true;
 	}
 
-	bool IPersistBase.Serialize( string name, ref Color value, Color defaultValue )
+	public bool Serialize( string name, ref Color value, Color defaultValue )
 	{
 		value = defaultValue;
 		return true;
 	}
 
-	bool IPersistBase.Serialize( string name, ref Image value, ChartFX.WinForms.Internal.ObjFlags flags )
+	public bool Serialize( string name, ref Image value, ChartFX.WinForms.Internal.ObjFlags flags )
 	{
 		return true;
 	}
 
 	public bool Serialize( string name, ref Color value )
 	{
-		return ( this as IPersistBase ).Serialize( name, ref value, Color.Empty );
+		return this.Serialize( name, ref value, Color.Empty );
 	}
 
 	/// <summary>
@@ -271,7 +271,7 @@ internal sealed class NullPersist : IPersistBase
 
 	bool IPersistBase.Serialize( string name, ref Image value )
 	{
-		return ( this as IPersistBase ).Serialize( name, ref value, 0 );
+		return this.Serialize( name, ref value, 0 );
 	}
 
 	public object SerializeAsFont( string name, object value, ChartFX.WinForms.Internal.ObjFlags flags )
@@ -311,7 +311,7 @@ internal sealed class NullPersist : IPersistBase
 
     int IPersistBase.FileContents { get { return mFileMask; } set { mFileMask = value; } }
 
-    int IPersistBase.FileMask { get { return mFileMask; } set { mFileMask = value; } }
+    public int FileMask { get { return mFileMask; } set { mFileMask = value; } }
 
     int IPersistBase.FileVersion { get { return mFileVersion; } set { mFileVersion = value; } }
 	
@@ -341,7 +341,28 @@ internal sealed class NullPersist : IPersistBase
 		return true;
 	}
 
-	EventHandler IPersistBase.CreateDelegate { get { return null; } set { } }
+	EventHandler IPersistBase.CreateObjectDelegate { get { return null; } set { } }
+
+	bool IPersistBase.Start( object objMain, string sSignature, PersFlags flagsInit )
+	{
+		return Start( objMain, sSignature, flagsInit, null );
+	}
+
+	void IDisposable.Dispose()
+	{
+		End();
+	}
+
+	bool IPersistBase.Serialize( string name, ref Point value )
+	{
+		value = Point.Empty;
+		return true;
+	}
+
+	bool IPersistBase.Serialize( string name, ref Font value )
+	{
+		return true;
+	}
 
     public bool OpenElement( string name )
     {

@@ -11,12 +11,12 @@ internal partial class ViewTransform : IDisposable
 	private readonly System.Drawing.Drawing2D.Matrix transform;
 
 	public ViewTransform(ElementModel metaData)
-		: this(metaData, Orientation2.a)
+		: this(metaData, Orientation2.Horizontal)
 	{
 	}
 
 	public ViewTransform(ElementModel metaData, Orientation2 nInnerState)
-		: this(metaData, nInnerState, Alignment.a)
+		: this(metaData, nInnerState, Alignment.Near)
 	{
 	}
 

@@ -164,6 +164,22 @@ Public Class clsWNTATemplateSetup
     End Sub
 
     ''' <summary>
+    ''' The forex ranges of the detail dialog are account ranges as well, picked from the same list
+    ''' as the chart-of-account ranges; the parent form needs nothing from this list.
+    ''' </summary>
+    Public Sub gf_DatagridLookupColumn(ByRef dgFormula As FMerge_DataGridViewEntry, ByRef iClickColumn As Integer, ByRef objParentForm As Object)
+        gf_DatagridLookupColumn(dgFormula, iClickColumn)
+    End Sub
+
+    ''' <summary>
+    ''' A range grid of the detail dialog has the layout of the notes template's account range
+    ''' grid: the row number, then the From and To account lookups in columns 1 and 2.
+    ''' </summary>
+    Public Overloads Function gf_IntializeForm(ByRef dgCustomDetail As FMerge_DataGridViewEntry) As Boolean
+        Return New clsWNTFSTemplateSetup().gf_IntializeCOADGV(dgCustomDetail)
+    End Function
+
+    ''' <summary>
     ''' Renders the embedded report to strLocation\stringName.xls and overwrites any existing file.
     ''' Returns False when inDataset has no tables.
     ''' </summary>

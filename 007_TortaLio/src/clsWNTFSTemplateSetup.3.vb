@@ -150,9 +150,9 @@ Partial Public Class clsWNTFSTemplateSetup
                 .Columns.Insert(2, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(2).HeaderText = "To Range"
                 .Columns(2).Tag = "Fin_COA_Code"
-                ' To Range takes what the grid width leaves after the other two columns, so a
-                ' 500-pixel grid gives 325.
-                .Columns(2).Width = .Width - 150 - 25
+                ' The detail dialogs' grids are only a few pixels wide until their group box is
+                ' shown, so the width is not taken from the grid; Fill below shares out the room.
+                .Columns(2).Width = 150
                 .Columns(2).Name = "RangeTo"
 
                 .Columns("No").ReadOnly = True

@@ -309,7 +309,7 @@ Public Class Rpt_Liquidity_Ratios
 
 #End Region
 
-    Public Sub Rpt_Liquidity_Ratios_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Public Overridable Sub Rpt_Liquidity_Ratios_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             ' Exceptions are discarded so that a failed save never stops the form from closing.
             If chkSaveUponClosing.Checked Then
@@ -418,7 +418,7 @@ Public Class Rpt_Liquidity_Ratios
         End Try
 
     End Sub
-    Public Sub Rpt_Reports_Ratio_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Public Overridable Sub Rpt_Reports_Ratio_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         ' Saved settings are applied only once the form is shown. The permission check then may
         ' close the form, and closing can save settings again.

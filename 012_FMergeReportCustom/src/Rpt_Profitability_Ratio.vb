@@ -22,11 +22,10 @@ Public Class Rpt_Profitability_Ratio
     End Sub
 
     Public Overrides Sub Rpt_Reports_Ratio_Shown(sender As Object, e As System.EventArgs)
-        ' The group permission check runs only when no earlier setting is restored.
-        If clsRptFormSetting.FormLoad_PreviousFormSetting(Me, Me.Name) = False Then
-            If clsData.gf_ValidateAllowViewForm("RatioAnalysis", clsData.UserGroupId) = False Then
-                Me.Close()
-            End If
+        ' Saved settings are applied before the access check, as in the other ratio screens.
+        Call clsRptFormSetting.FormLoad_PreviousFormSetting(Me, Me.Name, True)
+        If clsData.gf_ValidateAllowViewForm("RatioAnalysis", clsData.UserGroupId) = False Then
+            Me.Close()
         End If
     End Sub
 End Class

@@ -127,4 +127,59 @@ Public Class clsCOAImportTBBudget : Inherits FMergeBusiness.clsData
 
 #End Region
 
+#Region " Form Functions"
+
+    ''' <summary>
+    ''' Sets up the group, entity, plan and period lookups as the budget TB import does, and keeps
+    ''' its year type for the period lookup's columns.
+    ''' </summary>
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp,
+                                               ByRef cboEntity As FMerge_LookUp,
+                                               ByRef cboPeriod As FMerge_LookUp,
+                                               ByRef lblPeriod As Label,
+                                               ByRef cboPlan As FMerge_LookUp) As Boolean
+        pclsWBudgetProcessTB.gf_IntializeForm(cboGroup, cboEntity, cboPlan, cboPeriod, lblPeriod, Nothing)
+        pgTransactionYearType = pclsWBudgetProcessTB.pgTransactionYearType
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Fills the grid with the final budget TB of the entity, plan and period, followed by the three
+    ''' breakdown buttons (columns 9 to 11) that the screen opens its dialogs from.
+    ''' </summary>
+    Public Overloads Function gf_RetrieveRecord(ByRef dgvImportedTB As FMerge_DataGridViewEntry,
+                                                ByRef cboGroup As FMerge_LookUp,
+                                                ByRef cboEntity As FMerge_LookUp,
+                                                ByRef cboPeriod As FMerge_LookUp,
+                                                ByRef cboPlan As FMerge_LookUp) As DataSet
+        Try
+            Dim Pds As DataSet
+            dgvImportedTB.Columns.Clear()
+            Pds = pclsWBudgetProcessTB.gf_ProcessReport(cboPeriod, cboPeriod, cboEntity, cboPlan, True)
+            dgvImportedTB.DataSource = Pds.Tables(0)
+            dgvImportedTB.Refresh()
+
+            For Each sHeader As String In New String() {"Business Segment", "Customer Location", "Assets Location"}
+                Dim colButton As New DataGridViewButtonColumn
+                colButton.HeaderText = sHeader
+                colButton.Text = "Edit"
+                colButton.UseColumnTextForButtonValue = True
+                dgvImportedTB.Columns.Add(colButton)
+            Next
+
+            dgvImportedTB.Columns("COA_Code").HeaderText = "Account Code"
+            dgvImportedTB.Columns("COA_Code").ReadOnly = True
+            dgvImportedTB.Columns("Description").ReadOnly = True
+            dgvImportedTB.Columns("Fin_COA_Summary_Budget_Code").Visible = False
+            dgvImportedTB.Columns("Fin_COA_Code").Visible = False
+            dgvImportedTB.AllowUserToAddRows = False
+            Return Pds
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return Nothing
+        End Try
+    End Function
+
+#End Region
+
 End Class

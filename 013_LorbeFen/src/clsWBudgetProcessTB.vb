@@ -1894,4 +1894,41 @@ Public Class clsWBudgetProcessTB
         End Try
 
     End Function
+
+    ''' <summary>
+    ''' The year to date figures of one group account (COA_Code) of an entity in a budget plan up to
+    ''' a period, from its budget TB mapped through Trx_COAMap: Column1 and Column2 the debit and
+    ''' credit of the year before the period (opening), Column3 and Column4 those up to and with the
+    ''' period. The four figures are also handed back through the ByRef arguments.
+    ''' </summary>
+    Public Function RetrieveYearToDate(ByVal sCOACode As String, ByVal sEntityCode As String, ByVal sPeriodCode As String, ByVal sPlanCode As String,
+                                       ByRef decOpeningDebit As Decimal, ByRef decOpeningCredit As Decimal,
+                                       ByRef decMovementDebit As Decimal, ByRef decMovementCredit As Decimal,
+                                       ByVal sSelectType As String) As DataSet
+        Dim dsYTD As DataSet
+        dsYTD = gf_ExecuteStoredProcedureDataSet(CommandType.Text,
+            "SELECT ISNULL(SUM(CASE WHEN A.Fin_Period_Code < @FinPeriodCode THEN A.Debit ELSE 0 END),0), " &
+            "       ISNULL(SUM(CASE WHEN A.Fin_Period_Code < @FinPeriodCode THEN A.Credit ELSE 0 END),0), " &
+            "       ISNULL(SUM(A.Debit),0), ISNULL(SUM(A.Credit),0) " &
+            "FROM Trx_TBImport_Budget A WITH (NOLOCK) INNER JOIN Trx_COAMap B WITH (NOLOCK) ON " &
+            "     A.GroupCode = B.GroupCode AND A.EntityCode = B.EntityCode AND A.AccSource = B.AccSource " &
+            "     INNER JOIN M_COA_LevelFour C WITH (NOLOCK) ON B.Fin_COA_Code = C.Fin_COA_Code " &
+            "     INNER JOIN M_Period P WITH (NOLOCK) ON A.Fin_Period_Code = P.Fin_Period_Code " &
+            "WHERE A.GroupCode = @GroupCode AND A.EntityCode = @EntityCode AND C.COA_Code = @COACode AND " &
+            "      ISNULL(A.Fin_BudgetPlan_Code,0) = @PlanCode AND A.Fin_Period_Code <= @FinPeriodCode AND " &
+            "      P.Fin_Year_Code = (SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK) WHERE Fin_Period_Code = @FinPeriodCode)",
+            New SqlClient.SqlParameter("@GroupCode", IsDBNumberNull(intGroupId)), New SqlClient.SqlParameter("@EntityCode", IsDBNumberNull(sEntityCode)),
+            New SqlClient.SqlParameter("@COACode", IsDBStrNull(sCOACode)), New SqlClient.SqlParameter("@PlanCode", IsDBNumberNull(sPlanCode)),
+            New SqlClient.SqlParameter("@FinPeriodCode", IsDBNumberNull(sPeriodCode)))
+        With dsYTD.Tables(0)
+            If .Rows.Count > 0 Then
+                decOpeningDebit = CDec(.Rows(0)(0))
+                decOpeningCredit = CDec(.Rows(0)(1))
+                decMovementDebit = CDec(.Rows(0)(2))
+                decMovementCredit = CDec(.Rows(0)(3))
+            End If
+        End With
+        Return dsYTD
+    End Function
+
 End Class

@@ -16,7 +16,7 @@ Partial Public Class clsJournalEntryAddSgmt
     ''' are still refreshed and the function returns True. It returns False only when an
     ''' exception is caught, after the error handler has run.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sNextFinCode As String, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sNextFinCode As String, _
                                       ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, _
                                       ByRef cboEntity As FMerge_LookUp, _
                                       ByRef cboInvestingCo As FMerge_LookUp, _
@@ -422,7 +422,7 @@ Partial Public Class clsJournalEntryAddSgmt
     ''' returns False when the template has no main row, and the detail grid is then left
     ''' untouched. It does not reset the form, date or journal number.
     ''' </summary>
-    Public Function gf_RetrieveRecord(ByRef sFinTemplateCode As String, _
+    Public Overloads Function gf_RetrieveRecord(ByRef sFinTemplateCode As String, _
                                       ByRef cboInvestingCo As FMerge_LookUp, _
                                       ByRef cboEntity As FMerge_LookUp, _
                                       ByRef txtAggregate As FMerge_TextBox, _

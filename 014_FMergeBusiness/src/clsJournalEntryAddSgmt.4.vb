@@ -21,7 +21,7 @@ Partial Public Class clsJournalEntryAddSgmt
     ''' Loads a saved journal into the entry screen. It returns True even when no rows match, which
     ''' leaves the controls unchanged, and returns False only when an exception is caught.
     ''' </summary>
-    Public Function gf_RetrieveRecord( _
+    Public Overloads Function gf_RetrieveRecord( _
         ByRef sFinCode As String, _
         ByRef dgDetailEntry As FMerge_DataGridViewEntry, _
         ByRef cboEntity As FMerge_LookUp, _
@@ -230,7 +230,7 @@ Partial Public Class clsJournalEntryAddSgmt
     ''' query has no table or no rows. It does not touch the date or journal number, and it does not
     ''' hide segment columns.
     ''' </summary>
-    Public Function gf_RetrieveRecord( _
+    Public Overloads Function gf_RetrieveRecord( _
         ByRef sFinTemplateCode As String, _
         ByRef chkIncludeSegment As CheckBox, _
         ByRef cboInvestingCo As FMerge_LookUp, _

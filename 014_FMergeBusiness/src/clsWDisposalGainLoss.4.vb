@@ -84,15 +84,15 @@ Partial Public Class clsWDisposalGainLoss
                                                 ByRef cboWriteOffOCISub As FMerge_LookUp, _
                                                 ByRef numWriteOff As FMerge_NumberBox, _
                                                 ByRef numWriteOffTax As FMerge_NumberBox, _
-                                                ByRef numWriteOffNCI As FMerge_NumberBox, _
-                                                ByRef cboReserveOCISub As FMerge_LookUp, _
-                                                ByRef numReserve As FMerge_NumberBox, _
-                                                ByRef numReserveTax As FMerge_NumberBox, _
-                                                ByRef numReserveNCI As FMerge_NumberBox, _
-                                                ByRef cboOtherGoodwillOCISub As FMerge_LookUp, _
-                                                ByRef numOtherGoodwill As FMerge_NumberBox, _
-                                                ByRef numOtherGoodwillTax As FMerge_NumberBox, _
-                                                ByRef numOtherGoodwillNCI As FMerge_NumberBox _
+                                                Optional ByRef numWriteOffNCI As FMerge_NumberBox = Nothing, _
+                                                Optional ByRef cboReserveOCISub As FMerge_LookUp = Nothing, _
+                                                Optional ByRef numReserve As FMerge_NumberBox = Nothing, _
+                                                Optional ByRef numReserveTax As FMerge_NumberBox = Nothing, _
+                                                Optional ByRef numReserveNCI As FMerge_NumberBox = Nothing, _
+                                                Optional ByRef cboOtherGoodwillOCISub As FMerge_LookUp = Nothing, _
+                                                Optional ByRef numOtherGoodwill As FMerge_NumberBox = Nothing, _
+                                                Optional ByRef numOtherGoodwillTax As FMerge_NumberBox = Nothing, _
+                                                Optional ByRef numOtherGoodwillNCI As FMerge_NumberBox = Nothing _
                                                 ) As Boolean
 
 

@@ -9,7 +9,7 @@ Partial Public Class clsWDisposalGainLoss
     ''' sign picks the side: each row fills exactly one of cells 5 and 6, and the other gets 0. All
     ''' amounts are rounded to whole units before they are shown.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef numTotalSharePurchase As DrateTix.FMerge_NumberBox, ByRef numTotalShareIssue As DrateTix.FMerge_NumberBox,
+    Public Overloads Function gf_IntializeForm(ByRef numTotalSharePurchase As DrateTix.FMerge_NumberBox, ByRef numTotalShareIssue As DrateTix.FMerge_NumberBox,
                                    ByRef dgResult As DrateTix.FMerge_DataGridViewEntry,
                                    ByRef cboOtherIncome As DrateTix.FMerge_LookUp,
                                    ByRef txtAcquisition As DrateTix.FMerge_TextBox, ByRef numRemainPostAcqReserve As DrateTix.FMerge_NumberBox,

@@ -22,8 +22,8 @@ Partial Public Class clsWDisposalGainLoss
     ''' cboOtherGoodwill are used without a check, so Nothing for one of them lands in the catch and
     ''' stops the rest.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, ByRef cboGoodWill As FMerge_LookUp, ByRef cboReserve As FMerge_LookUp, _
-                                    ByRef cboAmortised As FMerge_LookUp, ByRef cboOtherGoodwill As FMerge_LookUp, ByRef cboMI_PL As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboEntity As FMerge_LookUp, ByRef cboGoodWill As FMerge_LookUp, ByRef cboReserve As FMerge_LookUp, _
+                                    ByRef cboAmortised As FMerge_LookUp, ByRef cboOtherGoodwill As FMerge_LookUp, Optional ByRef cboMI_PL As FMerge_LookUp = Nothing) As Boolean
 
         ' An exception in any block ends the setup at that point. The lookups after it are left
         ' unconfigured and the caller is not told.
@@ -123,10 +123,19 @@ Partial Public Class clsWDisposalGainLoss
     End Function
 
     ''' <summary>
+    ''' The group and period lookups of the wizards (the associate's setup); the entity lookup and
+    ''' the forex grid may be left out.
+    ''' </summary>
+    Public Overloads Function gf_IntializeForm(ByRef cboGroup As FMerge_LookUp, Optional ByRef cboEntity As FMerge_LookUp = Nothing, Optional ByRef cboPeriod As FMerge_LookUp = Nothing, _
+                                    Optional ByRef dgvTBForex As FMerge_DataGridViewEntry = Nothing, Optional ByRef lblPeriod As System.Windows.Forms.Label = Nothing) As Boolean
+        Return MyBase.gf_IntializeForm(cboGroup, cboEntity, cboPeriod, dgvTBForex, lblPeriod)
+    End Function
+
+    ''' <summary>
     ''' Second overload: realised gains come from level-one code '98', and other income uses the
     ''' shared lookup for codes 80 and 90. cboRealised must not be Nothing.
     ''' </summary>
-    Public Function gf_IntializeForm(ByRef cboRealised As FMerge_LookUp, ByRef cboOtherIncome As FMerge_LookUp) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboRealised As FMerge_LookUp, ByRef cboOtherIncome As FMerge_LookUp) As Boolean
 
         Try
             With cboRealised

@@ -3,7 +3,8 @@ Imports FMergeBusiness
 Public Class Trx_DisSeg_Assets
 
 #Region "Attributes"
-    Private pclsTrxCOAImportTBCountryAssets As New clsTrxDisSegAssets
+    ' Trx_DisSeg_Customer and Trx_DisSeg_Industries put their own segment class here.
+    Protected pclsTrxCOAImportTBCountryAssets As Object = New clsTrxDisSegAssets
     Private sImportCode, subEntityCode, sImportRate, sTotDebit, sTotCredit, sBeginDebit, sBeginCredit, sNewFinPeriodCode As String
     Private mblnDirty As clsData.Modified
     Private gclsError As New clsError

@@ -6,7 +6,7 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
 
     #Region "Form"
 
-    Private Sub W_ReMeasurementGainLossPreSubsi_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub W_ReMeasurementGainLossPreSubsi_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Default Load Setting
         pclsWDisposalGainLoss.gf_IntializeForm(cboGroup, _
                                                , _
@@ -38,7 +38,7 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
 
     End Sub
 
-    Private Sub W_ReMeasurementGainLossPreSubsi_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub W_ReMeasurementGainLossPreSubsi_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim strCaption As String = ""
         Dim blnAllow As Boolean
 

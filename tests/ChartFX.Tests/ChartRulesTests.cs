@@ -140,18 +140,60 @@ namespace ChartFX.Tests
         }
 
         [Fact]
+        public void AxisStepIsRoundedUpToTheUnitOfTheRange()
+        {
+            TickScale scale = new TickScale(new AxisY(), null, 0);
+            double step = 17, minorStep = 0;
+            scale.ComputeStep(100, ref step, ref minorStep);
+            Assert.Equal(20, step);
+        }
+
+        [Fact]
+        public void CrosstabTurnsRowHeadingsIntoSeriesAndAddsValuesMeetingInACell()
+        {
+            System.Data.DataTable table = new System.Data.DataTable();
+            table.Columns.Add("RowDesc1", typeof(string));
+            table.Columns.Add("RowDesc3", typeof(string));
+            table.Columns.Add("Amount", typeof(decimal));
+            table.Rows.Add("Sales", "2008", 10m);
+            table.Rows.Add("Cost", "2008", 5m);
+            table.Rows.Add("Cost", "2008", 1m);
+            table.Rows.Add("Sales", "2009", 12m);
+            CrosstabDataProvider crosstab = new CrosstabDataProvider();
+            crosstab.DataSource = table;
+            IDataProviderEx provider = crosstab;
+            FieldMapCollection fields = new FieldMapCollection();
+            fields.Add(new FieldMap("RowDesc1", FieldUsage.Label));
+            fields.Add(new FieldMap("RowDesc3", FieldUsage.XValue));
+            fields.Add(new FieldMap("Amount", FieldUsage.Value));
+            FieldMapCollection pivoted = provider.TransformFieldMap(fields);
+            PropertyDescriptorCollection columns = provider.GetItemProperties();
+            string rows = "";
+            provider.Position = -1;
+            while (provider.MoveNext())
+            {
+                foreach (FieldMap map in pivoted)
+                    rows += columns.Find(map.Name, true).GetValue(provider.Current) + "|";
+                rows += ";";
+            }
+            string series = "";
+            foreach (PropertyDescriptor column in provider.PostColumnItems())
+                series += column.DisplayName + "|";
+            Assert.Equal("Sales|Cost|", series);
+            Assert.Equal("2008|10|6|;2009|12||;", rows);
+        }
+
+        [Fact]
         public void ChartWithoutLicenceIsRefused()
         {
-            LicenseContext context = new LicenseContext();
-            Exception refused = Assert.Throws<LicenseException>(() => new ChartLicenseProvider().GetLicense(context, typeof(DataArray), null, true));
+            Exception refused = Assert.Throws<LicenseException>(() => new Chart());
             Assert.Contains("Couldn't get Run Time license", refused.Message);
         }
 
         [Fact]
         public void GaugeWithoutLicenceIsRefused()
         {
-            LicenseContext context = new LicenseContext();
-            Exception refused = Assert.Throws<LicenseException>(() => new SubscriptionLicenseProvider().GetLicense(context, typeof(SubscriptionLicense), null, true));
+            Exception refused = Assert.Throws<LicenseException>(() => new ChartFX.WinForms.Gauge.RadialGauge());
             Assert.Contains("Couldn't get Run Time license", refused.Message);
         }
     }

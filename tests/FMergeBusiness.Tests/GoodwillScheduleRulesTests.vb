@@ -86,4 +86,14 @@ Public Class GoodwillScheduleRulesTests
         Assert.Equal(clsError.resourcesError.GetString("TrxJournalAccCode"), ep.GetError(dgTB))
     End Sub
 
+    <Fact>
+    Public Sub GainLossScheduleIsNotSavedWithANilShareholding()
+        Dim ep As New ErrorProvider
+        Dim cboPercentage As New FMerge_LookUp With {.Text = "0"}
+
+        Assert.False(New clsTrxGoodwillScheduleMain().gf_Validate(ep, New FMerge_LookUp With {.Text = "Subsidiary A"}, New FMerge_LookUp With {.Text = "Disposal of Subsidiary"}, _
+                                                                 cboPercentage, New FMerge_TextBox, New DateTimePicker, "0"))
+        Assert.Equal(clsError.resourcesError.GetString("InvalidPercentage"), ep.GetError(cboPercentage))
+    End Sub
+
 End Class

@@ -98,6 +98,13 @@ namespace ChartFX.WinForms
 			set { shadow = value; Repaint(); }
 		}
 
+		/// <summary>Where the silhouette of a horizontal round shape starts on its end ellipse: a quarter turn past
+		/// the X angle, as the vertical ones start at minus the Y angle.</summary>
+		internal int CombinedAngle
+		{
+			get { return 90 + angleX; }
+		}
+
 		/// <summary>A copy of the view, not tied to the chart.</summary>
 		internal Attributes3D e()
 		{

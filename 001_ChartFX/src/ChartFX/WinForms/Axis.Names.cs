@@ -21,7 +21,22 @@ namespace ChartFX.WinForms
 		internal void GetScaleRange(out double min, out double max, bool scaled) { GetScaledRange(out min, out max, scaled); }
 		internal void GetMinMax(out double min, out double max, bool scaled) { GetScaledRange(out min, out max, scaled); }
 		internal ValueFormat GetValueFormat() { return GetActiveFormat(); }
+		internal ValueFormat ak() { return GetActiveFormat(); }
 		internal Pane Pane { get { return GetPane(); } }
+
+		object IUIObject.GetValue(UIValue value)
+		{
+			switch (value)
+			{
+				case UIValue.Foreground:
+				case UIValue.Background:
+					return TextColor;
+				case UIValue.Color:
+					return axisLine.Color;
+				default:
+					return null;
+			}
+		}
 	}
 
 	// The painter and the panes ask the axes to paint, collect, rescale and hit-test under the short name.

@@ -458,7 +458,7 @@ namespace ChartFX.WinForms
 			// No highlighting while the scroll bar is being dragged. EndMouseTrack clears the
 			// flag.
 			if(isHitDetected) return false;
-			if(e.MouseButton!=ChartFX.WinForms.Internal.Highlight.HitButton.None)
+			if(e.MouseButton!=System.Windows.Forms.MouseButtons.None)
 			{
 				e.Resolver = new ChartFX.WinForms.Internal.Highlight.AxisResolver(this);
 			}
@@ -496,7 +496,7 @@ namespace ChartFX.WinForms
 					e.Resolver = new ChartFX.WinForms.Internal.Highlight.AxisValueResolver(chart, this, nValue, ((styles & AxisStyles.HighlightValues)!=0) ? HighlightCondition.AxisValueExact : HighlightCondition.AxisValueInRange, true);
 				}
 			}
-			e.Mode |= ChartFX.WinForms.Internal.Highlight.HighlightModes.Immediate;	
+			e.Mode |= HighlightModes.Immediate;	
 			return true;
 		}
 	}

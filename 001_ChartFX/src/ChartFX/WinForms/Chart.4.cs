@@ -293,7 +293,7 @@ namespace ChartFX.WinForms
                 // A zero result means the hints did not map to a built-in gallery, so the
                 // extensions are asked, and they may also supply a 3D index.
                 if (gallery == 0)
-                    gallery = extensions.FindGalleryIndex(hints, out index3D);
+                    gallery = (Gallery)extensions.FindGalleryIndex(hints, out index3D);
                 // Change warnings are switched off only around the activation, so they are not
                 // raised while the gallery is being applied from these attributes.
                 this.globalAttributes.WarnOfGalleryChange = false;

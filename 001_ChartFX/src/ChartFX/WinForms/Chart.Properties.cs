@@ -22,19 +22,39 @@ namespace ChartFX.WinForms
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
 		public SeriesAttributesCollection Series
 		{
-			get { return seriesAttributes; }
+			get
+			{
+				// Made on first use and sized to the data, one entry a series.
+				if (seriesAttributes == null)
+				{
+					seriesAttributes = new SeriesAttributesCollection(this);
+					seriesAttributes.SyncWithData(activeDataValues);
+					((IAmbient)this).ReloadLegendBox();
+				}
+				return seriesAttributes;
+			}
 		}
 
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
 		public PointAttributesCollection Points
 		{
-			get { return pointAttributes; }
+			get
+			{
+				if (pointAttributes == null)
+					pointAttributes = new PointAttributesCollection(this);
+				return pointAttributes;
+			}
 		}
 
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
 		public ConditionalAttributesCollection ConditionalAttributes
 		{
-			get { return conditionalAttributes; }
+			get
+			{
+				if (conditionalAttributes == null)
+					conditionalAttributes = new ConditionalAttributesCollection(this);
+				return conditionalAttributes;
+			}
 		}
 
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
@@ -52,7 +72,12 @@ namespace ChartFX.WinForms
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
 		public RandomData RandomData
 		{
-			get { return randomData; }
+			get
+			{
+				if (randomData == null)
+					randomData = new RandomData(dataStore);
+				return randomData;
+			}
 		}
 
 		/// <summary>The main X axis.</summary>
@@ -106,31 +131,61 @@ namespace ChartFX.WinForms
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
 		public LegendBox LegendBox
 		{
-			get { return legendPanel; }
+			get
+			{
+				if (legendPanel == null)
+				{
+					legendPanel = new LegendBox(this);
+					AddDockableBar(legendPanel);
+				}
+				return legendPanel;
+			}
 		}
 
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
 		public DataGrid DataGrid
 		{
-			get { return grid; }
+			get
+			{
+				if (grid == null)
+				{
+					grid = new DataGrid(this);
+					AddDockableBar(grid);
+				}
+				return grid;
+			}
 		}
 
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
 		public ToolBar ToolBar
 		{
-			get { return toolBar; }
+			get
+			{
+				if (toolBar == null)
+					toolBar = CreateToolBar(false);
+				return toolBar;
+			}
 		}
 
 		[Browsable(false)]
 		public CommandCollection Commands
 		{
-			get { return commands; }
+			get
+			{
+				EnsureCommandCollection(false, false, false);
+				return commands;
+			}
 		}
 
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
 		public ExtensionCollection Extensions
 		{
-			get { return extensions; }
+			get
+			{
+				if (extensions == null)
+					extensions = new ExtensionCollection(this);
+				return extensions;
+			}
 		}
 
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
@@ -142,7 +197,19 @@ namespace ChartFX.WinForms
 		[Browsable(false)]
 		public Printer Printer
 		{
-			get { return printer; }
+			get
+			{
+				if (printer == null)
+					printer = new Printer(this);
+				return printer;
+			}
+		}
+
+		/// <summary>The margins around the plot area.</summary>
+		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
+		public Margins PlotAreaMargin
+		{
+			get { return chartMargins; }
 		}
 
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]

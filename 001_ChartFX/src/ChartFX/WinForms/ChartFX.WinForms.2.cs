@@ -116,7 +116,7 @@ namespace ChartFX.WinForms {
 			{
 				if((m_dwTypeProp & ChartFX.WinForms.Internal.GalleryProp.Marker)!=0 && m_attributesThis.markerShape!=MarkerShape.None)margin=m_attributesThis.markerSize+1;
 				else margin=0;
-				uy.a(drawText, text, point, margin, m_labelFont, un, uo);
+				uy.AddLabel(drawText, text, point, margin, m_labelFont, un, uo);
 				return;
 			}
 			// CurrentObject is cleared while the label is drawn and restored afterwards.

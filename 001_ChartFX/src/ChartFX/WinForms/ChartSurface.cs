@@ -187,6 +187,18 @@ namespace ChartFX.WinForms
 			catch (System.Security.SecurityException ) {}
 		}
 
+		/// <summary>Shows the value of a point being dragged in the tooltip.</summary>
+		internal void b(string text)
+		{
+			UpdateToolTip(text);
+		}
+
+		/// <summary>Takes the drag value off the tooltip once the drag ends.</summary>
+		internal void m()
+		{
+			ClearToolTip();
+		}
+
 		#endregion
 
 		#region #Rendering
@@ -354,6 +366,12 @@ namespace ChartFX.WinForms
 			this.suspendToolTip = false;
 			this.tracking = TrackMode.None;
 			this.mouseTracker = null;
+		}
+
+		/// <summary>The object the last click selected; the surface itself when none.</summary>
+		internal IUIObject GetSelectedObject()
+		{
+			return GetCurrentObject();
 		}
 
 		internal IUIObject GetCurrentObject()

@@ -12,7 +12,7 @@ using System.Drawing.Design;
 using System.Runtime.CompilerServices;
 using System.Globalization;
 
-	public sealed class CommandCollection : MarshalByRefObject, Internal.ICommandCollection, ICollection, IDisposable, Internal.IPersistable
+	public sealed partial class CommandCollection : MarshalByRefObject, Internal.ICommandCollection, ICollection, IDisposable, Internal.IPersistable
 	{
 		// - Fields 
 

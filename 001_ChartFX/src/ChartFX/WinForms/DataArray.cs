@@ -59,7 +59,7 @@ namespace ChartFX.WinForms
 			_vArr=(double[][])ps.Serialize("Data",_vArr,(string)null,ObjFlags.NoSerializeIfNull);
 			ps.Serialize("IsXValue",ref _isXValue,false);
 			ps.Serialize("Shared",ref _shared,false);
-			if (loading)
+			if (!loading)
 			{
 				// Counts come from the loaded jagged array; the point count is taken from the
 				// first series only.

@@ -7,6 +7,7 @@ namespace ChartFX.WinForms
     using System.Data;
     using System.Text;
     using System.Windows.Forms;
+    using IDataReader = System.Data.IDataReader;
 
     [TypeConverter(typeof(ExpandableObjectConverter))]
     public sealed class DataSourceSettings : IPersistable, IAssignDataProvider

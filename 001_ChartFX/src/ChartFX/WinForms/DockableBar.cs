@@ -256,6 +256,14 @@ namespace ChartFX.WinForms
 			return true;
 		}
 
+		bool IDockableBar.PaintTest(LayoutFlag layoutFlags)
+		{
+			// As for paints: print layouts leave out the bars flagged as interactive-only.
+			if ((layoutFlags & (LayoutFlag.Print | LayoutFlag.PrintLike)) != 0 && (m_flags & BarFlags.InteractiveOnly) != 0)
+				return false;
+			return true;
+		}
+
 		int IDockableBar.BarEvent(BarEvent x, object param)
 		{
 			// Only these three events are handled here. Every other event goes to the derived
@@ -286,7 +294,7 @@ namespace ChartFX.WinForms
 				return m_paintRectangle.Contains(x,y);
 		}
 
-		object IDockableBar.Control
+		System.Windows.Forms.Control IDockableBar.Control
 		{
 			get {return m_control;}
 		}

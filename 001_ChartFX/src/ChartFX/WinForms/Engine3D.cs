@@ -77,6 +77,12 @@ namespace ChartFX.WinForms
         Shadow IEngine3D.Shadow =>
             this.attributes.Shadow;
 
+        internal bool Rotated =>
+            this.attributes.Rotated;
+
+        internal Shadow Shadow =>
+            this.attributes.Shadow;
+
         /// <summary>
         /// The caller's point is left unchanged. When 3D is disabled, x and y pass through
         /// unchanged and z is ignored.

@@ -166,6 +166,26 @@ using System.Globalization;
       return null;
     }
 
+    /// <summary>
+    /// The built-in gallery a gallery object draws; 0 for an object of an extension, which
+    /// FindGalleryIndex looks up instead.
+    /// </summary>
+    internal Gallery d(IGalleryType A_0) {
+      if (A_0 is Galleries.Line) return Gallery.Lines;
+      if (A_0 is Galleries.Bar) return Gallery.Bar;
+      if (A_0 is Galleries.Area) return Gallery.Area;
+      if (A_0 is Galleries.Scatter) return Gallery.Scatter;
+      if (A_0 is Galleries.Pie) return Gallery.Pie;
+      if (A_0 is Galleries.Curve) return Gallery.Curve;
+      if (A_0 is Galleries.Pareto) return Gallery.Pareto;
+      if (A_0 is Galleries.HighLow) return Gallery.HighLowClose;
+      if (A_0 is Galleries.Surface) return Gallery.Surface;
+      if (A_0 is Galleries.Radar) return Gallery.Radar;
+      if (A_0 is Galleries.Pyramid) return Gallery.Pyramid;
+      if (A_0 is Galleries.Bubble) return Gallery.Bubble;
+      return (Gallery)0;
+    }
+
     internal int FindGalleryIndex(IGalleryType A_0, out int A_1) {
       if (galleries != null)
         foreach (DictionaryEntry entry in galleries)

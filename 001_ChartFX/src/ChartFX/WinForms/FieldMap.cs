@@ -4,9 +4,6 @@ using System.ComponentModel;
 using System.Drawing.Design;
 using System.Windows.Forms;
 
-using MarkerStyle=ChartFX.WinForms.Adornments.MarkerStyle;
-using FillStyle=ChartFX.WinForms.Adornments.FillStyle;
-using ChartMarker=ChartFX.WinForms.Adornments.ChartMarker;
 using ChartFX.WinForms.Internal;
 
 namespace ChartFX.WinForms {

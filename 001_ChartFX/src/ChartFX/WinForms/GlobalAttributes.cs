@@ -905,5 +905,29 @@ namespace ChartFX.WinForms
 		{
 			return !this.attributes.color.IsEmpty;
 		}
+
+		/// <summary>The extended interface of the active gallery; null when the gallery has none.</summary>
+		internal IGalleryTypeEx GalleryTypeEx
+		{
+			get { return this.GalleryType as IGalleryTypeEx; }
+		}
+
+		/// <summary>The type object of a built-in gallery, with its extended interface.</summary>
+		internal void GetGalleryType( Gallery gallery, out IGalleryType galleryType, out IGalleryTypeEx galleryTypeEx)
+		{
+			GetGalleryTypes( gallery, out galleryType, out galleryTypeEx);
+		}
+
+		/// <summary>True when the active gallery colours each point, not each series.</summary>
+		internal bool r()
+		{
+			return ( this.TypeProp & GalleryProp.OneSeries) != 0 || this.attributes.IsFlag( AttributesFlags.EachBar);
+		}
+
+		/// <summary>Asks the chart to repaint the parts the change touched.</summary>
+		private void a( RepaintFlags flags)
+		{
+			Invalidate( flags);
+		}
 	}
 }

@@ -7,7 +7,7 @@ namespace ChartFX.WinForms
 	/// The link an element of the chart (a title, a grid line, the series) leads to. The host is the
 	/// chart that resolves its URL; hasEvent tells that the chart raises an event on the link.
 	/// </summary>
-	public sealed class Link : IPersistable
+	public sealed class Link : IPersistable, ILink
 	{
 		object owner;
 		ILinkHost host;
@@ -35,6 +35,16 @@ namespace ChartFX.WinForms
 		{
 			get { return url; }
 			set { url = value; }
+		}
+
+		string ILink.FinalUrl
+		{
+			get
+			{
+				if (string.IsNullOrEmpty(url))
+					return null;
+				return host != null ? host.ResolveUrl(url) : url;
+			}
 		}
 
 		void IPersistable.Serialize(bool loading, IPersistBase ps)

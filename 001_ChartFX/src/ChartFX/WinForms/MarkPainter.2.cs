@@ -219,7 +219,7 @@ namespace ChartFX.WinForms
 		}
 		if (m_pointLabelOrganizer != null)
 		{
-			m_pointLabelOrganizer.Dispose();
+			m_pointLabelOrganizer.DisposeLabels();
 			m_pointLabelOrganizer = null;
 		}
 	}
@@ -480,9 +480,9 @@ namespace ChartFX.WinForms
 		switch (nSeries)
         {
 			case -3:
-				return ChartFX.WinForms.Internal.Highlight.HighlightState.Normal;
+				return HighlightState.Normal;
 			case -2:
-				return ChartFX.WinForms.Internal.Highlight.HighlightState.Highlighted;
+				return HighlightState.Highlighted;
 			case -1:
 				ht = HighlightType.Point;
 				m_oInfo.Point = nPoint;

@@ -193,7 +193,7 @@ namespace ChartFX.WinForms
 				SetClipRegion(new Rectangle(m_rcChart.X, m_rcChart.Y, m_rcChart.Width, m_rcChart.Height));
 			}
 
-			bool noHighlight = m_modeHighlight == ChartFX.WinForms.Internal.Highlight.HighlightModes.None;
+			bool noHighlight = m_modeHighlight == HighlightModes.None;
 			while (m_nValues != 0)
 			{
 				BeginLoop();
@@ -202,8 +202,8 @@ namespace ChartFX.WinForms
 				EndLoop(seriesStep, pointStep);
 			}
 
-			if (m_elementsPainter != null)
-				m_elementsPainter.Paint(m_gx, m_bConnected);
+			if (m_pointLabelOrganizer != null)
+				m_pointLabelOrganizer.Draw(m_gx, m_bConnected);
 
 			if (!m_fullPaint)
 			{

@@ -302,7 +302,7 @@ namespace ChartFX.WinForms
 
 			// When a legend is shown the category text is left out of labels, so only the
 			// percentage width is counted.
-			if (LegendVisible())
+			if (LegendVisible)
 			{
 				return;
 			}
@@ -330,7 +330,7 @@ namespace ChartFX.WinForms
 			StringBuilder sb = info.m_sb;
 			sb.Length = 0;
 
-			if (point >= 0 && !LegendVisible())
+			if (point >= 0 && !LegendVisible)
 			{
 				if (info.m_nLabelCount != 0)
 				{

@@ -341,7 +341,7 @@ namespace ChartFX.WinForms
 			}
 
 			if ((ud.License.f() & LicenseFlags.z) != 0)
-				this.DrawVersionInfo(this.m_gx, this.ud, 0f);
+				DrawVersionInfo(this.m_gx, this.ud, 0f);
 		}
 
 		/// <summary>

@@ -493,7 +493,7 @@ namespace ChartFX.WinForms
       state = HighlightState.Never;
 
       if (painter.m_modeHighlight != 0)
-        state = painter.m_highlightManager.Resolver.GetState(Highlight.HighlightType.Pane, this);
+        state = painter.m_highlightManager.Resolver.GetState(HighlightType.Pane, this);
 
       title.DrawWithHighlight(painter, null, ref bounds, true, state);
     }

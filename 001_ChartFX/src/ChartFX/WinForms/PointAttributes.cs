@@ -370,5 +370,11 @@ namespace ChartFX.WinForms
 			get { return (bool)owner.GetAttribute(AttributeCode.PointLabels_Visible, true); }
 			set { owner.SetAttribute(AttributeCode.PointLabels_Visible, value); }
 		}
+
+		public Font Font
+		{
+			get { return (Font)owner.GetAttribute(AttributeCode.PointLabels_Font, true); }
+			set { owner.SetAttribute(AttributeCode.PointLabels_Font, value); }
+		}
 	}
 }

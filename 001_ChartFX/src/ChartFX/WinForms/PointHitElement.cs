@@ -180,7 +180,7 @@ namespace ChartFX.WinForms
 					dX = 0d;
 			}
 
-			m_chart.AllSeries.PointLabelOrganizer.c();
+			m_chart.AllSeries.PointLabelOrganizer.SuspendAutoArrange();
 			if (!(si.m_bUseXData))
 			{
 				if (si.m_bHorizontal)
@@ -268,7 +268,7 @@ namespace ChartFX.WinForms
 				// restore former tooltip
 				m_chart.DrawWindow.m();
 			}
-			m_chart.AllSeries.PointLabelOrganizer.f();
+			m_chart.AllSeries.PointLabelOrganizer.ResumeAutoArrange();
 		}
 
 		#endregion IUIObject

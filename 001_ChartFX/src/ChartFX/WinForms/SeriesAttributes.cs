@@ -121,6 +121,11 @@ namespace ChartFX.WinForms
 			get { return GalleryHolder.galleryType; }
 		}
 
+		internal IGalleryTypeEx GalleryTypeEx
+		{
+			get { return GalleryHolder.galleryTypeEx; }
+		}
+
 		internal int GalleryIndex
 		{
 			get { return GalleryHolder.galleryIndex; }
@@ -150,6 +155,27 @@ namespace ChartFX.WinForms
 			store.galleryIndex = galleryIndex;
 			store.typeProp = galleryType != null ? galleryType.GetProperties(galleryIndex) : default(GalleryProp);
 			store.SetAttribute(AttributeCode.Gallery, gallery);
+		}
+
+		/// <summary>Paints the series after all the others, in front of them.</summary>
+		public void BringToFront()
+		{
+			MoveSeries(true);
+		}
+
+		/// <summary>Paints the series before all the others, behind them.</summary>
+		public void SendToBack()
+		{
+			MoveSeries(false);
+		}
+
+		void MoveSeries(bool toFront)
+		{
+			if (Ambient == null)
+				return;
+			IDataEx data = Ambient.ScaleInfo.m_dataRaw;
+			if (data != null)
+				data.GetSeriesAttributes().MoveSeries(data, Series, toFront);
 		}
 
 		/// <summary>A marker step below one would skip every marker; it is kept at one at least.</summary>

@@ -108,6 +108,58 @@ namespace ChartFX.WinForms
 			}
 		}
 
+		/// <summary>Gives every series of the data its item, for the labels read from a data source.</summary>
+		internal void AutoLabels(IData data)
+		{
+			SyncWithData(data);
+		}
+
+		/// <summary>
+		/// Moves a series, with its data, to the end of the order (painted last, in front of the others)
+		/// or to the start (painted first, behind them).
+		/// </summary>
+		internal void MoveSeries(IDataEx data, int series, bool toFront)
+		{
+			int count = data.Series;
+			if(series < 0 || series >= count)
+				return;
+			// order[place] is the series that goes to that place.
+			int[] order = new int[count];
+			int place = 0;
+			if(!toFront)
+				order[place++] = series;
+			for(int s = 0; s < count; s++)
+				if(s != series)
+					order[place++] = s;
+			if(toFront)
+				order[place] = series;
+			data.ReorderSeries(order);
+
+			SyncWithData(data);
+			int[] rank = new int[count];
+			for(int i = 0; i < count; i++)
+				rank[order[i]] = i;
+			this.Sort(new SeriesRankComparer(rank));
+			for(int i = 0; i < Count; i++)
+				this[i].Series = i;
+			Repaint(RepaintFlags.Data | RepaintFlags.Legend);
+		}
+
+		class SeriesRankComparer : IComparer
+		{
+			readonly int[] rank;
+
+			public SeriesRankComparer(int[] rank)
+			{
+				this.rank = rank;
+			}
+
+			public int Compare(object x, object y)
+			{
+				return rank[((SeriesAttributes)x).Series] - rank[((SeriesAttributes)y).Series];
+			}
+		}
+
 		#region ICollectionEditable Interface implementation
 
 		void ICollectionEditable.EndEdit()

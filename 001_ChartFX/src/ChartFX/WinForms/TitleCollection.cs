@@ -66,6 +66,19 @@ namespace ChartFX.WinForms
 			}
 		}
 
+		/// <summary>The first title whose band holds the painter's detection point, or null.</summary>
+		internal IUIObject a(MarkPainter painter, Rectangle[] rects)
+		{
+			foreach (Title title in this)
+			{
+				Rectangle rect = Rectangle.Empty;
+				title.DrawWithHighlight(painter, rects, ref rect, false, HighlightState.Normal);
+				if (painter.DetectCheck())
+					return title;
+			}
+			return null;
+		}
+
 		internal void b(MarkPainter painter, Rectangle[] rects)
 		{
 			Paint(painter, rects);

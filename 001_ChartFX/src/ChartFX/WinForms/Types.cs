@@ -52,17 +52,19 @@ namespace ChartFX.WinForms
     [System.Flags]
     public enum AxisPaint
     {
+        // The painter asks panes and X axes for Before plus the five parts (0x801F) and masks by number the grid lines
+        // (0x3) and labels (0x4), which scroll with the content.
         None = 0,
-        After = 0x1,
-        Axis = 0x2,
-        Before = 0x4,
-        CustomGrid = 0x8,
-        Detected = 0x10,
-        FullPaint = 0x20,
-        Grid = 0x40,
-        Labels = 0x80,
+        After = 0x20,
+        Axis = 0x8,
+        Before = 0x8000,
+        CustomGrid = 0x2,
+        Detected = 0x40,
+        FullPaint = 0x80,
+        Grid = 0x1,
+        Labels = 0x4,
         NoBorder = 0x100,
-        Title = 0x200,
+        Title = 0x10,
     }
     public enum AxisPosition
     {
@@ -100,12 +102,6 @@ namespace ChartFX.WinForms
         Raised = 3,
         Shadow = 4,
     }
-    public enum BorderStyle
-    {
-        None = 0,
-        Fixed3D = 1,
-        FixedSingle = 2,
-    }
     [System.Flags]
     public enum ChartResources
     {
@@ -131,79 +127,82 @@ namespace ChartFX.WinForms
     }
     public enum CommandId
     {
-        Antialiasing = 0,
-        AxesNone = 1,
-        AxesOptionsDialog = 2,
-        AxesSettings = 3,
-        Axis2Levels = 4,
-        AxisGrid = 5,
-        AxisInterlaced = 6,
-        AxisShowLabels = 7,
-        AxisVertical = 8,
-        AxisVisible = 9,
-        AxisX2Levels = 10,
-        AxisXGrid = 11,
-        AxisXInterlaced = 12,
-        AxisXShowLabels = 13,
-        AxisXVertical = 14,
-        AxisXVisible = 15,
-        BringSeriesToFront = 16,
-        Cluster = 17,
-        Color = 18,
-        ColorCombo = 19,
-        ColorSelector = 20,
-        CompactDates = 21,
-        CompactDay = 22,
-        CompactMonth = 23,
-        CompactNone = 24,
-        CompactQuarter = 25,
-        CompactYear = 26,
-        ContextMenuAxis = 27,
-        DataGrid = 28,
-        EditTitle = 29,
-        ExportBitmap = 30,
-        ExportData = 31,
-        ExportFile = 32,
-        ExportMetafile = 33,
-        FillModeSolid = 34,
-        FirstPredefined = 35,
-        Font = 36,
-        Gallery = 37,
-        LegendBox = 38,
-        Line = 39,
-        LoadPersonalized = 40,
-        MenuBar = 41,
-        Options = 42,
-        PageSetup = 43,
-        PaletteSelector = 44,
-        PointLabels = 45,
-        Print = 46,
-        PrintDialog = 47,
-        PrintPreview = 48,
-        RestoreDefaults = 49,
-        Rotate = 50,
-        RotateX = 51,
-        RotateY = 52,
-        SavePersonalized = 53,
-        SendSeriesToBack = 54,
-        Show3D = 55,
-        ShowText = 56,
-        StackedNo = 57,
-        TextColor = 58,
-        ToolBar = 59,
-        ToolLeft = 60,
-        View3D = 61,
-        Zoom = 62,
-        Zoom100 = 63,
-        Zoom150 = 64,
-        Zoom200 = 65,
-        Zoom400 = 66,
-    }
-    public enum CommandPaintStyle
-    {
-        Flat = 0,
+        // FirstPredefined plus the command's index in the chart's command list, as ChartCommandHandler,
+        // the options pages and the context menus count them; the ids the code does not fix sit from index 200.
+        Antialiasing = 29640,
+        AxesNone = 29504,
+        AxesOptionsDialog = 29642,
+        AxesSettings = 29643,
+        Axis2Levels = 29644,
+        AxisGrid = 29645,
+        AxisInterlaced = 29646,
+        AxisShowLabels = 29647,
+        AxisVertical = 29648,
+        AxisVisible = 29649,
+        AxisX2Levels = 29650,
+        AxisXGrid = 29651,
+        AxisXInterlaced = 29652,
+        AxisXShowLabels = 29653,
+        AxisXVertical = 29654,
+        AxisXVisible = 29655,
+        BringSeriesToFront = 29656,
+        Cluster = 29657,
+        Color = 29658,
+        ColorCombo = 29659,
+        ColorSelector = 29660,
+        CompactDates = 29661,
+        CompactDay = 29560,
+        CompactMonth = 29562,
+        CompactNone = 29559,
+        CompactQuarter = 29563,
+        CompactYear = 29564,
+        ContextMenuAxis = 29475,
+        DataGrid = 29668,
+        EditTitle = 29669,
+        ExportBitmap = 29670,
+        ExportData = 29671,
+        ExportFile = 29672,
+        ExportMetafile = 29673,
+        FillModeSolid = 29508,
+        FirstPredefined = 29440,
+        Font = 29676,
+        Gallery = 29467,
+        LegendBox = 29678,
+        Line = 29481,
+        LoadPersonalized = 29680,
+        MenuBar = 29681,
+        Options = 29682,
+        PageSetup = 29683,
+        PaletteSelector = 29684,
+        PointLabels = 29685,
+        Print = 29686,
+        PrintDialog = 29687,
+        PrintPreview = 29688,
+        RestoreDefaults = 29689,
+        Rotate = 29690,
+        RotateX = 29691,
+        RotateY = 29692,
+        SavePersonalized = 29693,
+        SendSeriesToBack = 29694,
+        Show3D = 29695,
+        ShowText = 29696,
+        StackedNo = 29501,
+        TextColor = 29698,
+        ToolBar = 29699,
+        ToolLeft = 29540,
+        View3D = 29701,
+        Zoom = 29702,
+        Zoom100 = 29703,
+        Zoom150 = 29704,
+        Zoom200 = 29705,
+        Zoom400 = 29706,
     }
     [System.Flags]
+    public enum CommandPaintStyle
+    {
+        // A style bit: the toolbar painter tests (style & Flat) (PaintXP).
+        Flat = 0x1,
+    }
     public enum ContentLayout
     {
         Center = 0,
@@ -218,10 +217,11 @@ namespace ChartFX.WinForms
     }
     public enum DockArea
     {
-        Bottom = 0,
-        Left = 1,
+        // The order of the plot area's margins (ScaleInfoBase.GetMarginsArray, which titles index by their dock).
+        Left = 0,
+        Top = 1,
         Right = 2,
-        Top = 3,
+        Bottom = 3,
     }
     public enum DockBorder
     {
@@ -240,18 +240,19 @@ namespace ChartFX.WinForms
     [System.Flags]
     public enum Face
     {
-        All = 0x1,
-        Back = 0x2,
-        Bottom = 0x4,
-        Front = 0x8,
-        Left = 0x10,
-        LeftBorder = 0x20,
-        NoDefaultBrush = 0x40,
-        NoShadows = 0x80,
-        NoSideBorders = 0x100,
-        Right = 0x200,
-        RightBorder = 0x400,
-        Top = 0x800,
+        // The low 16 bits carry the BorderEffect (Engine3D.DrawFace); horizontal bars swap Right/Left with Top/Bottom.
+        All = Front | Back | Right | Left | Top | Bottom,
+        Back = 0x20000,
+        Bottom = 0x200000,
+        Front = 0x10000,
+        Left = 0x80000,
+        LeftBorder = 0x2000000,
+        NoDefaultBrush = 0x400000,
+        NoShadows = 0x800000,
+        NoSideBorders = 0x1000000,
+        Right = 0x40000,
+        RightBorder = 0x4000000,
+        Top = 0x100000,
     }
     public enum FieldUsage
     {
@@ -274,7 +275,8 @@ namespace ChartFX.WinForms
         CustomGridlinesText = 0x8,
         Data = 0x10,
         DataBind = 0x20,
-        Default = 0x40,
+        // Everything a chart file keeps but the licence; a template keeps the same without the data.
+        Default = AxisSections | ColorsAndStyles | CustomElements | Data | DataBind | DockableBars | Extensions | Fonts | General | PerPointAttributes | PrinterInfo | Scale | ScrollZoomInfo | SeriesAttributes | Titles,
         DockableBars = 0x80,
         Extensions = 0x100,
         Fonts = 0x200,
@@ -286,7 +288,7 @@ namespace ChartFX.WinForms
         Scale = 0x8000,
         ScrollZoomInfo = 0x10000,
         SeriesAttributes = 0x20000,
-        Template = 0x40000,
+        Template = AxisSections | ColorsAndStyles | CustomElements | DockableBars | Extensions | Fonts | General | PerPointAttributes | PrinterInfo | Scale | ScrollZoomInfo | SeriesAttributes | Titles,
         Text = 0x80000,
         Titles = 0x100000,
         TitlesText = 0x200000,
@@ -316,12 +318,14 @@ namespace ChartFX.WinForms
     [System.Flags]
     public enum HighlightModes
     {
+        // The low bits (0x7) are the highlight flags copied into the mode
+        // (HighlightAttributes.ModeMask): Dimmed is the flag bit 0x2, 0x4 carries the Url flag.
         None = 0,
-        Dimmed = 0x1,
-        GlobalChange = 0x2,
-        Immediate = 0x4,
+        Dimmed = 0x2,
         On = 0x8,
-        Transition = 0x10,
+        Immediate = 0x10,
+        GlobalChange = 0x20,
+        Transition = 0x40,
     }
     public enum HighlightSpeed
     {
@@ -349,6 +353,7 @@ namespace ChartFX.WinForms
         SeriesPoint = 8,
         Pane = 9,
     }
+    [System.Flags]
     public enum Highlightable
     {
         No = 0,
@@ -411,27 +416,30 @@ namespace ChartFX.WinForms
         c = Deployment,
         d = All,
     }
+    [System.Flags]
     public enum LicenseTypes
     {
-        Expired = 0,
+        // Flags (IContainerX.CheckExtension returns Expired | Invalid | Trial); a good key returns none of them.
+        Expired = 0x4,
         Invalid = 1,
         Trial = 2,
     }
     public enum MarkerShape
     {
+        // Many cycles the series through the shapes 1 to 11; the editor lists the shapes by value.
         None = 0,
         Circle = 1,
         Cross = 2,
         Diamond = 3,
         HorizontalLine = 4,
         InvertedTriangle = 5,
-        Many = 6,
-        Marble = 7,
-        Picture = 8,
-        Rect = 9,
-        Triangle = 10,
-        VerticalLine = 11,
-        X = 12,
+        Many = 11,
+        Marble = 6,
+        Picture = 12,
+        Rect = 7,
+        Triangle = 8,
+        VerticalLine = 9,
+        X = 10,
     }
     [System.Flags]
     public enum RadarOptions
@@ -440,7 +448,7 @@ namespace ChartFX.WinForms
         Clockwise = 0x2,
         Closed = 0x4,
         FillArea = 0x8,
-        None2 = 0x10,
+        None2 = ShowLines | Closed | Clockwise,
         Shadows = 0x20,
         ShowLines = 0x40,
     }
@@ -460,10 +468,10 @@ namespace ChartFX.WinForms
     }
     public enum Stacked
     {
-        None = 0,
-        No = 1,
-        Normal = 2,
-        Stacked100 = 3,
+        None = No,
+        No = 0,
+        Normal = 1,
+        Stacked100 = 2,
         False = No,
     }
     public enum Theme
@@ -499,7 +507,7 @@ namespace ChartFX.WinForms
         AutoScale = 0x20,
         BreakZero = 0x40,
         Centered = 0x80,
-        Default = 0x100,
+        Default = AutoScale | ForceZero,
         DetectArea = 0x200,
         FixRightAligned = 0x400,
         ForceZero = 0x800,
@@ -529,17 +537,20 @@ namespace ChartFX.WinForms
         AllowScroll = 0x2,
         Arrows3D = 0x4,
         CacheImage = 0x8,
-        Default = 0x10,
+        // Tooltips and context menus (0x40000) are on unless turned off, as the "ToolTips" and
+        // "ContextMenus" entries the chart persists assume; Monochrome and ToolTips take the bits
+        // those entries store (0x200, 0x20000), and crosshairs are 0x10000.
+        Default = DoubleBuffer | ToolTips | 0x40000,
         DoubleBuffer = 0x20,
         GetTipDrag = 0x40,
         HideZLabels = 0x80,
-        Monochrome = 0x100,
-        NoTextSmoothing = 0x200,
+        Monochrome = 0x200,
+        NoTextSmoothing = 0x100,
         OnlyChart = 0x400,
         PaintMarker = 0x800,
         PaintNoChart = 0x1000,
         ScrollBars = 0x2000,
-        ToolTips = 0x4000,
+        ToolTips = 0x20000,
     }
     [System.Flags]
     public enum CommandStyles

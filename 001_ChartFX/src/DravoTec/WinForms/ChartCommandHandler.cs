@@ -577,7 +577,7 @@ namespace ChartFX.WinForms
 					// With no title yet, one is added so there is always a first title to edit.
 					if( m_chart.Titles.Count == 0 )
 						m_chart.Titles.Add( new TitleDockable() );
-					m_chart.Titles[0].Edit();
+					m_chart.Titles[0].BeginEdit();
 					break;
 
 				case CommandId.ExportBitmap:
@@ -631,7 +631,7 @@ namespace ChartFX.WinForms
 					break;
 
 				case CommandId.AxesOptionsDialog:
-					if( !m_ambient.ShowPropertiesDialog( null, 2 ) )
+					if( !m_chart.ShowPropertiesDialog( null, 2 ) )
 						bRet = false;
 					break;
 

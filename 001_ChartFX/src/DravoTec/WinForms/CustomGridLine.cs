@@ -107,7 +107,7 @@ namespace ChartFX.WinForms
 				// With this flag, the boolean ShowText, ShowLine and OutsideText entries are
 				// mapped onto their style bits. ShowText and ShowLine set the Hide bits when
 				// false.
-				if((info.Flags & ObjFlags.NoSerializeHighlight) != 0)
+				if((info.Flags & PersFlags.Flags) != 0)
 				{
 					style = (CustomGridLineStyles)(int)ChartUtilities.a( info, "ShowText",
 						(uint)(int)style, (uint)CustomGridLineStyles.HideText, true, false);
@@ -178,7 +178,7 @@ namespace ChartFX.WinForms
 			bool	bHorizontal = axis.IsHorizontal( scale );
 			HighlightState hstate = HighlightState.Normal;
 
-			if (painter.IsHighlightActive())
+			if (painter.IsHighlightActive)
 				hstate = painter.m_highlightManager.GetState(HighlightType.CustomGridLine, this);
 
 			int		nLinePos = -1;
@@ -225,7 +225,7 @@ namespace ChartFX.WinForms
 				else
 					color = TextColor;
 
-				if(painter.IsHighlightActive())
+				if(painter.IsHighlightActive)
 					color=painter.GetStateColor(color, hstate);
 
 				Rectangle	rc;

@@ -70,6 +70,33 @@ namespace ChartFX.WinForms
 				this.highlightType = HighlightType.SeriesPoint;
 			}
 
+			/// <summary>Monochrome painting: black lines and plain gray stripes.</summary>
+			internal bool d
+			{
+				get { return this.monochrome; }
+			}
+
+			/// <summary>
+			/// Starts a group of cells (row headers, column headers or data): what their highlight
+			/// state is asked for, their text colour, the colour of the alternate rows or columns
+			/// (Color.Empty: the same) and the text alignment.
+			/// </summary>
+			internal void a(HighlightType type, System.Drawing.Color textColor, System.Drawing.Color alternateColor, System.Drawing.StringAlignment alignment)
+			{
+				this.DisposeTexts();
+				this.highlightType = type;
+				if (this.monochrome)
+				{
+					textColor = System.Drawing.Color.Black;
+					alternateColor = System.Drawing.Color.Empty;
+				}
+				this.defaultText = new DrawText(textColor, alignment, System.Drawing.StringAlignment.Center, DrawTextStyles.SingleLine);
+				if (alternateColor.IsEmpty)
+					this.alternateText = this.defaultText;
+				else
+					this.alternateText = new DrawText(alternateColor, alignment, System.Drawing.StringAlignment.Center, DrawTextStyles.SingleLine);
+			}
+
 			/// <summary>
 			/// Returns the highlight state so the caller can react to it. Font and color changed
 			/// for this cell are restored before returning.

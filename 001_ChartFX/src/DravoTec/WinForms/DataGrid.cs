@@ -604,7 +604,7 @@ namespace ChartFX.WinForms
       Axis xAssignedAxis;
       this.editText = GetCellText(out xAssignedAxis);
       control.Text = this.editText;
-      control.BorderStyle = BorderStyle.None;
+      control.BorderStyle = System.Windows.Forms.BorderStyle.None;
 
       Color backColor, foreColor;
       if (verticalState.highlightIndex == 0 && showHeader)

@@ -13,15 +13,30 @@ namespace ChartFX.WinForms.Adornments
         Vertical = 6,
         Linear = 7,
     }
+    // ImageBorder keeps a table indexed by these values (0 to 19, without gaps) in which the
+    // variants of Arch (3 to 5), Solid (7 to 13) and Rounded (17 to 19) load their family's images.
     public enum ImageBorderType
     {
-        Arch = 0,
-        Rounded = 1,
-        RoundedShadow = 2,
-        Solid = 3,
-        CutCorners = 4,
-        Type3DExtrusion = 5,
-        HighRes = 6,
+        CutCorners = 0,
+        HighRes = 1,
+        Arch = 2,
+        Arch2 = 3,
+        Arch3 = 4,
+        Arch4 = 5,
+        Solid = 6,
+        Solid2 = 7,
+        Solid3 = 8,
+        Solid4 = 9,
+        Solid5 = 10,
+        Solid6 = 11,
+        Solid7 = 12,
+        Solid8 = 13,
+        Type3DExtrusion = 14,
+        Type3DExtrusion2 = 15,
+        Rounded = 16,
+        RoundedShadow = 17,
+        Rounded2 = 18,
+        Rounded3 = 19,
     }
     public enum SimpleBorderType
     {

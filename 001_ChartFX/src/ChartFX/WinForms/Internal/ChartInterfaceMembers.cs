@@ -13,6 +13,12 @@ namespace ChartFX.WinForms.Internal
 		void Paint(int depth, PaintMarkBase paint, out int nSeriesPainted, out int nPointsPainted);
 	}
 
+	public partial interface IGalleryTypeEx
+	{
+		void Activate(int galleryIndex, bool activate, int series, Chart chart);
+		bool CanActivate(int gallery, int series);
+	}
+
 	public partial interface IGalleryTypeHitTest
 	{
 		bool HitTest(int nGallery, PaintMarkBase ms, int x, int y, out IUIObject obj);

@@ -131,8 +131,14 @@ namespace ChartFX.WinForms.Internal
 			m.Dispose();
 		}
 
+		/// <summary>Draws in the colour given; Color.Empty draws in the text's own colour.</summary>
 		public void DrawString(IGraphicsEx gx, Font font, string text, ref Rectangle rect, Color color)
 		{
+			if (color.IsEmpty)
+			{
+				DrawString(gx, font, text, ref rect);
+				return;
+			}
 			Color old = Color;
 			Color = color;
 			DrawString(gx, font, text, ref rect);

@@ -49,6 +49,9 @@ namespace ChartFX.WinForms.Internal
 		void FillPie(Brush brush, Rectangle rect, double startAngle, double sweepAngle);
 		void FillPolygon(Brush brush, Point[] points);
 		void FillPath(Brush brush, GraphicsPath path);
+		void FillRectangles(Brush brush, Rectangle[] rects);
+		GraphicsExCaps Caps { get; }
+		void RenderToolBarCommand(int commandId, object item, Rectangle bounds);
 	}
 
 	/// <summary>An IGraphicsEx over a System.Drawing.Graphics; disposing it disposes the Graphics.</summary>
@@ -156,6 +159,22 @@ namespace ChartFX.WinForms.Internal
 		public void FillPie(Brush brush, Rectangle rect, double startAngle, double sweepAngle) { graphics.FillPie(brush, rect, (float)startAngle, (float)sweepAngle); }
 		public void FillPolygon(Brush brush, Point[] points) { graphics.FillPolygon(brush, points); }
 		public void FillPath(Brush brush, GraphicsPath path) { graphics.FillPath(brush, path); }
+		public void FillRectangles(Brush brush, Rectangle[] rects) { graphics.FillRectangles(brush, rects); }
+
+		/// <summary>GDI+ draws curves itself and clips what falls outside on either side.</summary>
+		public GraphicsExCaps Caps
+		{
+			get { return GraphicsExCaps.ClipUp | GraphicsExCaps.ClipDown; }
+		}
+
+		/// <summary>
+		/// Makes the toolbar command the object being painted, the item when one is given, else the
+		/// command's id, so what is drawn next in the bounds belongs to it.
+		/// </summary>
+		public void RenderToolBarCommand(int commandId, object item, Rectangle bounds)
+		{
+			currentObject = item != null ? item : commandId;
+		}
 
 		public void Dispose()
 		{

@@ -752,5 +752,42 @@ namespace ChartFX.WinForms.Internal
             arguments[1] = ((ILicense)this).Serial;
             show.Invoke(null, arguments);
         }
+
+        // The licence as the chart's draw surface, painter and logo read it.
+
+        /// <summary>True while the chart is locked (MarkLocked), so that a click only opens the licence dialog.</summary>
+        internal bool b()
+        {
+            return (statusFlags & LicenseFlags.DesignMode) != 0;
+        }
+
+        /// <summary>True when an evaluation run is allowed (CanRunTrial).</summary>
+        internal bool b(bool force)
+        {
+            return CanRunTrial(force);
+        }
+
+        /// <summary>The serial number of the licence, as shown in the registration notice.</summary>
+        internal string d()
+        {
+            return ComputeSerial();
+        }
+
+        internal LicenseFlags f()
+        {
+            return GetStatusFlags();
+        }
+
+        /// <summary>The message of the licence shown at the bottom of the chart; null for none.</summary>
+        internal string o()
+        {
+            return message;
+        }
+
+        /// <summary>The extra "name=value;" entries of the licence.</summary>
+        internal string w()
+        {
+            return extra;
+        }
     }
 }

@@ -186,13 +186,8 @@ namespace ChartFX.WinForms.Internal
 		internal bool uv;
 		internal bool ux;
 		internal bool va;
-		internal Image uz;
-		internal int vc;
-		internal int vf;
-		internal Rectangle vd;
-		internal Pane ve;
-		internal PaneCollection vg;
-		internal ScaleInfoBase vh;
+		// The watermark image, loaded once for every chart (MarkPainter.DrawVersionInfo).
+		internal static Image uz;
 
 		/// <summary>The chart's global attributes as this pass uses them.</summary>
 		internal AttributesBase AttributesGlobal
@@ -219,6 +214,7 @@ namespace ChartFX.WinForms.Internal
 		public abstract AttributesBase CurrentAttributes { get; }
 		public abstract Color FrameColor { get; }
 		public abstract Color GridColor { get; }
+		public abstract Color InsideColor { get; }
 		public abstract Color DimmedColor(Color color);
 		public abstract Pen CreateBorderPen(Color color, BorderEffect effect, out bool visible);
 		public abstract Pen CreatePen(Line line, ElementColor elementColor);

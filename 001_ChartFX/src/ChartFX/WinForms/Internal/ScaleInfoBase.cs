@@ -96,6 +96,12 @@ namespace ChartFX.WinForms.Internal
 		internal bool HasFloor;
 		internal bool EvenSpacing;
 
+		/// <summary>True when the points stand at their X values instead of one after the other.</summary>
+		internal bool UseXData
+		{
+			get { return m_bUseXData; }
+		}
+
 		/// <summary>Dots per inch of the screen; sizes in the chart are given at 96.</summary>
 		internal static double ScreenDpi
 		{
@@ -119,6 +125,12 @@ namespace ChartFX.WinForms.Internal
 
 		/// <summary>A size given at 96 dpi in pixels of the device being painted.</summary>
 		internal abstract int LogicalToPhysical(int value);
+
+		/// <summary>A length given at 96 dpi (pixels per unit of an axis) in device pixels, unrounded.</summary>
+		internal double LogicalToPhysical(double value)
+		{
+			return value * m_nLogX / 96.0;
+		}
 
 		internal abstract bool IsFlag(AttributesFlags flag);
 		internal abstract bool IsStyle(ChartStyles style);

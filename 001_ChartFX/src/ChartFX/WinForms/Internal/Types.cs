@@ -106,18 +106,21 @@ namespace ChartFX.WinForms.Internal
     }
     public enum ElementColor
     {
-        AxisColor = 0,
+        // A palette holds 28 element colours (Palette.GetElementColor indexes them by this value). The chart's back
+        // colour is element 0, its plot area colour 2, its fore and border colour 11, point label text 9; a line's
+        // fallback element is the line's own (axis line, grid line).
+        AxisColor = 5,
         AxisLine = 1,
-        AxisText = 2,
+        AxisText = 6,
         AxisTickLabel = 3,
         AxisTitleAndLabel = 4,
-        Background = 5,
-        Chart = 6,
-        ChartForeground = 7,
+        Background = 0,
+        Chart = 2,
+        ChartForeground = 11,
         DataGridBackground = 8,
-        DataGridBackground2 = 9,
+        DataGridBackground2 = 27,
         DataGridBackgroundHeader = 10,
-        DataGridForeground = 11,
+        DataGridForeground = 7,
         DataGridForeground2 = 12,
         DataGridForegroundHeader = 13,
         DataGridGrid = 14,
@@ -130,14 +133,14 @@ namespace ChartFX.WinForms.Internal
         GridLine = 21,
         LegendBackground = 22,
         LegendTextColor = 23,
-        Line = 24,
+        Line = AxisColor,
         MenuElement = 25,
         PointLabel = 26,
-        PointLabelText = 27,
-        Red = 28,
-        AlertMask = 29,
-        Label = 30,
-        Major = 31,
+        PointLabelText = 9,
+        Red = 24,
+        AlertMask = ChartForeground,
+        Label = ChartForeground,
+        Major = Grid,
     }
     [System.Flags]
     public enum Flag3D
@@ -171,26 +174,28 @@ namespace ChartFX.WinForms.Internal
         Size CalcSize(int padding);
     }
     [System.Flags]
-    public enum PaintBar
+    public enum PaintBar : long
     {
-        Background = 0x1,
-        BackgroundFilled = 0x2,
+        // By number: the painter's Default 0x1, Background 0x80, Contents 0x10000, Frame 0x20000 (MarkPainter), and the
+        // Complete 0x2 and Client 0x8 every chart paint adds, which Chart.BeginPaintBar tests.
+        Background = 0x80,
+        BackgroundFilled = 0x200,
         Backscreen = 0x4,
-        Bar = 0x8,
+        Bar = 0x20,
         Border = 0x10,
-        Client = 0x20,
+        Client = 0x8,
         ClientImage = 0x40,
-        Complete = 0x80,
-        Contents = 0x100,
-        Default = 0x200,
+        Complete = 0x2,
+        Contents = 0x10000,
+        Default = 0x1,
         Export = 0x400,
         fixedArea = 0x800,
         Foreground = 0x1000,
-        Frame = 0x2000,
+        Frame = 0x20000,
         FullControl = 0x4000,
         ImageOnly = 0x8000,
-        Layout = 0x10000,
-        Legend = 0x20000,
+        Layout = 0x100,
+        Legend = 0x2000,
         NoBackImage = 0x40000,
         PaintFrame = 0x80000,
         PaintWholeRect = 0x100000,
@@ -202,7 +207,13 @@ namespace ChartFX.WinForms.Internal
         Text = 0x4000000,
         Transparent = 0x8000000,
         UseOldDisplayRectangle = 0x10000000,
-        Back = 0x20000000,
+        // Set while painting a frame snapshot; with D3 as well the layout bounds are kept. Both lie
+        // in the low 32 bits, as the image background tests them as int.
+        FrameSnapshotD3 = 0x20000000,
+        FrameSnapshotD2 = 0x40000000,
+        Back = 0x100000000,
+        // Image border pieces are composed off-screen first, so their overlaps do not blend twice.
+        TransparentOverlap = 0x200000000,
     }
     public enum UIString
     {
@@ -269,14 +280,16 @@ namespace ChartFX.WinForms.Internal
     public enum AttributesFlags
     {
         None = 0,
-        Cluster = 0x1,
-        EachBar = 0x2,
+        // The values the painter clears by number (MarkPainter: Show3D, Horizontal, Cluster) and the
+        // global attributes write by number (GlobalAttributes.Serialize: the others but HideSeries).
+        Cluster = 0x20000,
+        EachBar = 0x10000,
         HideSeries = 0x4,
-        Horizontal = 0x8,
-        InternalBorder = 0x10,
-        NoBorders = 0x20,
-        Show3D = 0x40,
-        UseBorderForLines = 0x80,
+        Horizontal = 0x200,
+        InternalBorder = 0x2000000,
+        NoBorders = 0x4000000,
+        Show3D = 0x100,
+        UseBorderForLines = 0x1,
     }
     [System.Flags]
     public enum AxisFlags
@@ -324,18 +337,19 @@ namespace ChartFX.WinForms.Internal
     [System.Flags]
     public enum ChartFlags
     {
+        // Of the bits 0xE0 only Persisted is used: the chart clears that group before it writes its flags (Chart.2.cs).
         b = 0x1,
         HasFont = 0x2,
         HasFullTrust = 0x4,
         i = 0x8,
         k = 0x10,
-        l = 0x20,
-        m = 0x40,
-        NoInvalidate = 0x80,
+        l = 0x20000,
+        m = 0x800,
+        NoInvalidate = 0x40000,
         NoRepaint = 0x100,
         NoSeriesGalleryValidation = 0x200,
         OnLoading = 0x400,
-        Persisted = 0x800,
+        Persisted = 0x40,
         PersonalizeInitialized = 0x1000,
         q = 0x2000,
         Serializing = 0x4000,
@@ -424,16 +438,16 @@ namespace ChartFX.WinForms.Internal
     public enum LicenseFlags : long
     {
         None = 0,
-        aa = 0x1L,
+        aa = 0x200000000L,
         ae = 0x2L,
-        al = 0x4L,
+        al = 0x4000000L,
         am = 0x8L,
         an = 0x10L,
         CallerCheck = 0x20L,
         CallerLicense = 0x40L,
         CallerMismatch = 0x80L,
         DataMismatch = 0x100L,
-        DesignMode = 0x200L,
+        DesignMode = 0x20000000L,
         Evaluation = 0x400L,
         HasComment = 0x800L,
         HasCompany = 0x1000L,
@@ -450,14 +464,14 @@ namespace ChartFX.WinForms.Internal
         HasScope = 0x800000L,
         HasSerialNumber = 0x1000000L,
         HasStatusOverride = 0x2000000L,
-        HasTrialDays = 0x4000000L,
+        HasTrialDays = 0x4L,
         HasVersion = 0x8000000L,
         InvalidEncoding = 0x10000000L,
-        MachineLocked = 0x20000000L,
+        MachineLocked = 0x200L,
         s = 0x40000000L,
         Sha1Missing = 0x80000000L,
         SignatureMissing = 0x100000000L,
-        TimeLimited = 0x200000000L,
+        TimeLimited = 0x1L,
         Upgrade = 0x400000000L,
         Valid = 0x800000000L,
         VerificationFailure = 0x1000000000L,
@@ -498,11 +512,11 @@ namespace ChartFX.WinForms.Internal
         AxisY = 0x2,
         BkColor = 0x4,
         Border = 0x8,
-        BorderColor = 0x10,
+        BorderColor = 0x100,
         BorderEffect = 0x20,
         BorderStyle = 0x40,
         BorderWidth = 0x80,
-        Color = 0x100,
+        Color = 0x10,
         CylSides = 0x200,
         FillMode = 0x400,
         Gallery = 0x800,
@@ -537,8 +551,8 @@ namespace ChartFX.WinForms.Internal
         AcumScale = 0x1,
         AcumSeries = 0x2,
         AlwaysHorz = 0x4,
-        Axis = 0x8,
-        Centered = 0x10,
+        Axis = 0x1000,
+        Centered = 0x80000000L,
         ClipStraight = 0x20,
         Connected = 0x40,
         ConnectedZAxis = 0x80,
@@ -546,7 +560,7 @@ namespace ChartFX.WinForms.Internal
         Cylinder = 0x200,
         ForcesZoom = 0x400,
         Horz = 0x800,
-        InfoString = 0x1000,
+        InfoString = 0x8,
         LabelsAllowed = 0x2000,
         Legend = 0x4000,
         Marker = 0x8000,
@@ -565,7 +579,7 @@ namespace ChartFX.WinForms.Internal
         Percentage = 0x10000000,
         PointHighlighting = 0x20000000,
         SideBySide = 0x40000000,
-        Stacked = 0x80000000L,
+        Stacked = 0x10,
         StackedAPI = 0x100000000L,
         StackedDefault = 0x200000000L,
         UseIniValues = 0x400000000L,
@@ -599,13 +613,13 @@ namespace ChartFX.WinForms.Internal
     public enum ObjFlags : long
     {
         None = 0,
-        Array = 0x1,
+        Array = 0x20,
         ArrayElement = 0x2,
-        Binary = 0x4,
-        Collection = 0x8,
+        Binary = 0x8,
+        Collection = 0x4,
         Default = 0x10,
-        Disable = 0x20,
-        Elements = 0x40,
+        Disable = 0x1,
+        Elements = 0x200000000L,
         Embedded = 0x80,
         Enum = 0x100,
         Final = 0x200,
@@ -632,7 +646,7 @@ namespace ChartFX.WinForms.Internal
         Packed = 0x40000000,
         Persistent = 0x80000000L,
         Pointer = 0x100000000L,
-        Polymorphic = 0x200000000L,
+        Polymorphic = 0x40,
         ReadArrayElement = 0x400000000L,
         ReadOnly = 0x800000000L,
         Reference = 0x1000000000L,
@@ -668,9 +682,10 @@ namespace ChartFX.WinForms.Internal
     [System.Flags]
     public enum PersFlags
     {
+        // Merge (keep what a load leaves unset) and Flags (one named entry per flag) are read by number as 1 and 2.
         None = 0,
-        Copy = 0x1,
-        DoubleQuoteCfxAssemblyNames = 0x2,
+        Copy = 0x1000,
+        DoubleQuoteCfxAssemblyNames = 0x80000,
         ForGetParams = 0x4,
         ForSetParams = 0x8,
         Indent = 0x10,
@@ -681,14 +696,14 @@ namespace ChartFX.WinForms.Internal
         Version = 0x200,
         BackwardsCompatible = 0x400,
         NoNsConvert = 0x800,
-        Merge = 0x1000,
+        Merge = 0x1,
         AllowNull = 0x2000,
         AssemblyVersion = 0x4000,
         Binary = 0x8000,
         Design = 0x10000,
         ConfigOnly = 0x20000,
         SkipCommands = 0x40000,
-        Flags = 0x80000,
+        Flags = 0x2,
         Loading = Read,
     }
     [System.Flags]
@@ -712,10 +727,10 @@ namespace ChartFX.WinForms.Internal
         None = 0,
         NONE = None,
         // The sides: one bit a dock side, 1 << DockArea (Title.GetRepaintFlag).
-        Bottom = 0x1,
-        Left = 0x2,
+        Left = 0x1,
+        Top = 0x2,
         Right = 0x4,
-        Top = 0x8,
+        Bottom = 0x8,
         AdjustBottom = Bottom,
         AdjustLeft = Left,
         AdjustRight = Right,
@@ -853,13 +868,13 @@ namespace ChartFX.WinForms.Internal
     [System.Flags]
     public enum TitleFlags
     {
-        Custom = 0x1,
+        Custom = 0x40,
         FixedDock = 0x2,
         ForceResize = 0x4,
         HasAxisMarks = 0x8,
         Hidden = 0x10,
         IgnoreLayout = 0x20,
-        PlotAreaOnly = 0x40,
+        PlotAreaOnly = 0x1,
         RichText = 0x80,
         ScaleAxisStyle = 0x100,
         SetDock = 0x200,
@@ -986,6 +1001,7 @@ namespace ChartFX.WinForms.Internal
         int SelectedIndex { get; set; }
         void SetSelector(int command);
     }
+    [System.Flags]
     public enum CommandStates
     {
         Checked = 0x1,
@@ -1130,7 +1146,7 @@ namespace ChartFX.WinForms.Internal
         int ZOrder { get; }
         bool PaintTest(PaintBar paintBar);
         int BarEvent(BarEvent x, object param);
-        object Control { get; }
+        Control Control { get; }
         void AddToFrame(IFrame frame);
         int ExternalGap { get; }
         IFrame Frame { get; }
@@ -1147,6 +1163,8 @@ namespace ChartFX.WinForms.Internal
     }
     public partial interface IDualData
     {
+        IDataEx Data { get; }
+        IDataEx RawData { get; }
     }
     public partial interface IEngine3D
     {
@@ -1262,6 +1280,7 @@ namespace ChartFX.WinForms.Internal
         HighlightState GetState(HighlightType type, object obj);
         Highlightable CanHighlight(HighlightType type, object obj);
         HighlightModes Mode { get; }
+        bool Enabled { get; }
         void Ignore(IHighlightSource source);
         IUIObject GetUIObject(HighlightEventArgs e);
         int Lock(int lockCount);
@@ -1372,7 +1391,8 @@ namespace ChartFX.WinForms.Internal
     }
     public partial interface IPersistable
     {
-        void Serialize(bool loading, IPersistBase ps);
+        // saving is true when the persist object writes (the writers pass true, the readers false).
+        void Serialize(bool saving, IPersistBase ps);
     }
     internal partial interface IPropertyPageProvider : IUIObject
     {

@@ -31,6 +31,15 @@ namespace ChartFX.WinForms.Gauge
         private IDigitalAdapter mAdapter;
         private readonly DigitalPanel mContainer;
 
+        internal DigitalAppearance(DigitalPanel container)
+        {
+            mContainer = container;
+            mAttributes = new LayoutAttributes(this);
+            mSize = defaultSize;
+            mTransparency = DefaultSize;
+            mStyle = DefaultStyle;
+        }
+
         /// <summary>
         /// Serializes the digital appearance.
         /// </summary>
@@ -329,7 +338,7 @@ namespace ChartFX.WinForms.Gauge
         {
             get
             {
-                return DigitalAdapter.CharacterSet();
+                return DigitalAdapter.SupportedCharacters;
             }
         }
 

@@ -8,6 +8,11 @@ namespace ChartFX.WinForms.Gauge
         BehindIndicators = 0,
         AboveIndicators = 1,
         OutsideBorder = 2,
+        /// <summary>
+        /// The name older designers wrote for an annotation in the middle of the gauge; it is drawn
+        /// as BehindIndicators.
+        /// </summary>
+        Center = 3,
     }
 
     /// <summary>

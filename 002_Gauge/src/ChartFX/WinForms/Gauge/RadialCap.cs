@@ -26,6 +26,11 @@ namespace ChartFX.WinForms.Gauge
 		float						_Size=DefaultSizeOfCap;
 		readonly RadialScale	_Scale;
 
+		internal RadialCap(RadialScale scale)
+		{
+			this._Scale=scale;
+		}
+
 		///<exclude/>
 		protected override void SerializeImpl(bool bSaving, ChartFX.WinForms.Internal.IPersistBase pers)
 		{
@@ -117,7 +122,7 @@ namespace ChartFX.WinForms.Gauge
 
 			}
 		
-			((IPathNode)this.RootNode).SetChildrenOrder(this.VerticalPosition==RadialCapVerticalPosition.BehindNeedles ? RenderLayer.Backward : RenderLayer.Forward);
+			((IPathNode)this.RootNode).SetChildrenOrder(this.VerticalPosition==RadialCapVerticalPosition.BehindNeedles ? RenderLayer.Background : RenderLayer.Foreground);
 		}
 
 		///<summary>

@@ -50,7 +50,7 @@ namespace ChartFX.WinForms.Adornments
 
 			// The pixel format is cached from the loaded image, because assigning the field
 			// directly bypasses the Image setter.
-			if (fLoading)
+			if (!fLoading)
 				this.pixelFormat = image == null ? PixelFormat.Undefined : image.PixelFormat;
 		}
 

@@ -76,7 +76,7 @@ namespace ChartFX.WinForms.Adornments {
 		void IPersistable.Serialize(bool reader, IPersistBase writer) {
 			type = (ImageBorderType)writer.Serialize("Type", type, ImageBorderType.RoundedShadow);
 			writer.Serialize("Color", ref frm.c);
-			if (reader) {
+			if (!reader) {
 				SetType(type, true);
 			}
 		}

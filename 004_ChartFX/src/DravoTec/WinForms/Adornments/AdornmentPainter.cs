@@ -12,7 +12,7 @@ namespace ChartFX.WinForms.Adornments
 	/// Base for painters that load frame settings from a stored description; subclasses supply
 	/// disposal and layout, and may read extra fields via ReadCustom.
 	/// </summary>
-	internal abstract class AdornmentPainter : IDisposable
+	internal abstract partial class AdornmentPainter : IDisposable
 	{
     public AdornmentPainter()
     {
@@ -42,9 +42,9 @@ namespace ChartFX.WinForms.Adornments
     internal Color BorderColor;
     internal ElementColor FillColorKind;
 
-    public abstract void Dispose();
+    public virtual void Dispose() { ReleaseRecolor(); }
 
-    public abstract AdornmentLayout GetLayout();
+    public virtual AdornmentLayout GetLayout() { return Layout; }
 
     internal static Rectangle ReadRectangle(IDataReader oReader)
     {

@@ -253,7 +253,7 @@ namespace ChartFX.WinForms.Internal.UI
 
             if (null != sPalette)
             {
-                ChartUtilities.DrawPaletteItem(e.Graphics, e.Bounds, sPalette,
+                ChartUtilities.DrawPaletteSample(e.Graphics, e.Bounds, sPalette,
                     ((e.State & DrawItemState.Selected) != 0));
             }
         }

@@ -34,5 +34,25 @@ namespace ChartFX.WinForms.Internal.UI
 		public virtual void ApplyToSeries()
 		{
 		}
+
+		/// <summary>Loads the page: a chart page takes the chart, a series page the series picked on it.</summary>
+		internal void a(object chartObject, IUIObject uiObject, OptionsDialog dialog)
+		{
+			SetChart(chartObject, uiObject, dialog);
+			LoadSeries(chartObject, uiObject, dialog);
+		}
+
+		/// <summary>True when the page's changes may be saved.</summary>
+		internal bool a()
+		{
+			return AllowsEdit() && CanApply();
+		}
+
+		/// <summary>Saves the page's changes.</summary>
+		internal void b()
+		{
+			ApplyChanges();
+			ApplyToSeries();
+		}
 	}
 }

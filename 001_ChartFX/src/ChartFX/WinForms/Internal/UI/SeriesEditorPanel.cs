@@ -428,7 +428,7 @@ namespace ChartFX.WinForms.Internal.UI
             int ig;
             if ((int) gallery <= 20)
             {
-                chart.AllSeries.GetGalleryType(gallery, out igt, out igt2);
+                chart.AllSeries.GetGalleryTypes(gallery, out igt, out igt2);
                 ig = (int) gallery;
             }
             else

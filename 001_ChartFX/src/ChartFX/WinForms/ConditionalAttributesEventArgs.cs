@@ -1,0 +1,9 @@
+using System;
+
+namespace ChartFX.WinForms
+{
+	/// <summary>Raised for the conditional attributes of the chart.</summary>
+	public class ConditionalAttributesEventArgs : EventArgs
+	{
+	}
+}

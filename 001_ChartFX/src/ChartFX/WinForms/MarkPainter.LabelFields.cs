@@ -1,0 +1,26 @@
+using System.Drawing;
+
+namespace ChartFX.WinForms
+{
+	// The point label settings of the pass as the label painting (ChartFX.WinForms.2.cs) names them.
+	sealed partial class MarkPainter
+	{
+		/// <summary>The organizer that places the point labels; null when labels are drawn where they fall.</summary>
+		private PointLabelOrganizer uy
+		{
+			get { return m_pointLabelOrganizer; }
+		}
+
+		/// <summary>The brush the point label backgrounds are filled with; null for none.</summary>
+		private Brush un
+		{
+			get { return m_labelBackBrush; }
+		}
+
+		/// <summary>The pen the point label borders are drawn with; null for none.</summary>
+		private Pen uo
+		{
+			get { return m_labelBorderPen; }
+		}
+	}
+}

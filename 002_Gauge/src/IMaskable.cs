@@ -1,0 +1,11 @@
+using ChartFX.WinForms.Gauge.VectorialEngine;
+
+/// <summary>An element whose image's shapes can be shown or hidden by what they stand for.</summary>
+internal interface IMaskable
+{
+	/// <summary>Shows or hides the shapes of the type.</summary>
+	void a(MaskTypes mType, bool bValue);
+
+	/// <summary>Shows or hides the shapes of the type.</summary>
+	void b(MaskTypes mType, bool bValue);
+}

@@ -1,0 +1,6 @@
+using System;
+
+/// <summary>Tells of a change in the gauge's drawing tree.</summary>
+internal sealed class TreeChangeEventArgs : EventArgs
+{
+}

@@ -1,0 +1,14 @@
+using System;
+
+namespace ChartFX.WinForms.Adornments
+{
+	/// <summary>How an image border paints its pieces.</summary>
+	[Flags]
+	internal enum BorderFlags
+	{
+		// The inner frame (facet) is painted rather than the outer border.
+		a = 0x1,
+		// The frame's interior is filled, so the widest corner pieces are kept.
+		b = 0x2,
+	}
+}

@@ -1,0 +1,23 @@
+Imports DrateTix
+
+''' <summary>
+''' The audit adjustment screen checks an entry before every save; a journal number with a space is
+''' refused on the number box before anything is looked up.
+''' </summary>
+Public Class AuditAdjustmentTests
+
+    <Fact>
+    Public Sub JournalNumberWithSpaceIsRefusedBeforeSaving()
+        Dim objError As New ErrorProvider
+        Dim txtJournalNo As New FMerge_TextBox
+        txtJournalNo.Text = "AJ 001"
+
+        Dim blnValid As Boolean = New ValsaNo.clsAuditAdjustment().gf_Validate(objError, "", New FMerge_DataGridViewEntry, _
+                                    New FMerge_TextBox, New FMerge_TextBox, New FMerge_LookUp, New FMerge_LookUp, _
+                                    txtJournalNo, New DateTimePicker, New CheckBox)
+
+        Assert.False(blnValid)
+        Assert.Equal("Journal number cannot contain space.", objError.GetError(txtJournalNo))
+    End Sub
+
+End Class
