@@ -9,8 +9,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
     ''' (code not 0) is deleted first and saved again under a new code, handed back in sFinGoodwillCode.
     ''' Then come the main record, the disposal lines of dgTB ("NewDisposal", piecemeal "AddDisposal"),
     ''' the acquisition lines of dgTB2 ("NewAcq"), the result and the extra record; a full disposal also
-    ''' saves its OCI record and retained earnings working, and remaining shares with a gain are saved.
-    ''' Account codes left empty are saved as 0. False on any failure.
+    ''' saves its OCI record and retained earnings working, and the remaining shares are saved when their
+    ''' remeasurement gain is not 0. Account codes left empty are saved as 0. False on any failure.
     ''' </summary>
     Public Function gf_SaveGoodwill(ByRef sFinGoodwillCode As String, ByRef dtDate As DateTimePicker, ByRef cboType As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
                                     ByRef numPerentageShareHolding As Double, ByRef numCostOfInvestment As Double, ByRef numDisposalProceed As Double, _

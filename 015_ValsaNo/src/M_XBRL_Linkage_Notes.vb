@@ -50,7 +50,7 @@ Partial Public Class M_XBRL_Linkage_Notes
     ''' validation or save leaves the user on the current record. Any other answer moves without
     ''' saving, so the edits are lost.
     ''' </summary>
-    Private Sub tlbBsForm_ToolBarbtnDown_Click()
+    Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click
         With pclsMXBRLLinkageNotes
             If clsData.gf_NavigateRecord(mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 'to check the user have the right for Insert/Update/Delete the data
@@ -79,7 +79,7 @@ Partial Public Class M_XBRL_Linkage_Notes
     ''' Mirrors the down button: save on Yes, and move only if the save succeeds; otherwise move at
     ''' once and drop the edits.
     ''' </summary>
-    Private Sub tlbBsForm_ToolBarbtnUp_Click()
+    Private Sub tlbBsForm_ToolBarbtnUp_Click() Handles tlbBsForm.ToolBarbtnUp_Click
         With pclsMXBRLLinkageNotes
             If clsData.gf_NavigateRecord(mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 'to check the user have the right for Insert/Update/Delete the data
@@ -139,12 +139,12 @@ Partial Public Class M_XBRL_Linkage_Notes
         End Try
     End Sub
 
-    Private Sub DataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDesc.TextChanged, txtCode.TextChanged, cboNTFSSubTransTo.TextChanged, cboNTFSSubTransFrom.TextChanged, cboValueType.TextChanged, cboNature.TextChanged, cboNTFSSubCategory.TextChanged
         mblnDirty = clsData.Modified.True
         objErrorProvider.Clear()
     End Sub
 
-    Private Sub chkDisableXBRLCat_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkDisableXBRLCat_CheckedChanged(sender As Object, e As EventArgs) Handles chkDisableXBRLCat.CheckedChanged
 
         mblnDirty = clsData.Modified.True
         objErrorProvider.Clear()
@@ -176,7 +176,7 @@ Partial Public Class M_XBRL_Linkage_Notes
         End If
     End Sub
 
-    Private Sub chkNotDefaultValueType_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkNotDefaultValueType_CheckedChanged(sender As Object, e As EventArgs) Handles chkNotDefaultValueType.CheckedChanged
         Try
             mblnDirty = clsData.Modified.True
             objErrorProvider.Clear()
@@ -198,7 +198,7 @@ Partial Public Class M_XBRL_Linkage_Notes
     End Sub
 
     'On Select Tab Pane we view that there not something wrong we check it.
-    Private Sub tabXBRL_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub tabXBRL_SelectedIndexChanged(sender As Object, e As EventArgs) Handles tabXBRL.SelectedIndexChanged
         'XBRL Integration
         'Disabled Only select linkage tab after that user able to switch to another tab
         If tabXBRL.SelectedIndex = 1 Or tabXBRL.SelectedIndex = 2 Then
@@ -227,7 +227,7 @@ Partial Public Class M_XBRL_Linkage_Notes
     End Sub
 
     'We used to if user want to see new data.
-    Private Sub TabInfomation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TabInfomation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
         With pclsMXBRLLinkageNotes
             ' Index 0 resets the form to a blank entry and rebuilds the summary without asking
             ' about unsaved changes.
@@ -252,7 +252,7 @@ Partial Public Class M_XBRL_Linkage_Notes
     End Sub
 
     'On Leave some one enter some data then we check that data.
-    Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
         ' When iClickTime is 1, leaving the tab neither prompts nor clears the form.
         If iClickTime = 1 Then
             'for Insert new record and close form have same conditions

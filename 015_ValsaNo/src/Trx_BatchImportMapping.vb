@@ -95,7 +95,7 @@ Public Class Trx_BatchImportMapping
         blnCopy = False
         mblnDirty = clsData.Modified.Saved
 
-        SplashFrom().LoadingCircle1.Active = False
+        SplashFrom.LoadingCircle1.Active = False
         Me.Cursor = Cursors.Default
 
         ' Check Valid User Security (View)
@@ -603,7 +603,7 @@ Public Class Trx_BatchImportMapping
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()
-            SplashFrom().LoadingCircle1.Active = False
+            SplashFrom.LoadingCircle1.Active = False
         End Try
 
     End Sub
@@ -768,7 +768,7 @@ Public Class Trx_BatchImportMapping
             Threading.Thread.ResetAbort()
             Threading.Thread.Sleep(1000)
 
-            SplashFrom().LoadingCircle1.Active = False
+            SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
@@ -777,7 +777,7 @@ Public Class Trx_BatchImportMapping
             dgvDetails.SetBack_UserChoose_first_VerticalScrollRowIndex_Display()
             Me.Cursor = Cursors.Default
             Application.DoEvents()
-            SplashFrom().LoadingCircle1.Active = False
+            SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()

@@ -83,7 +83,7 @@ Partial Public Class clsAutomationIntercoOffset
 
     Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, _
     ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef chkAll As CheckBox, ByRef sFormName As String, ByRef blnIsSubGroup As Boolean, _
-    ByRef cboExportOption As DrateTix.FMerge_LookUp, ByRef cboImportOption As DrateTix.FMerge_LookUp, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
+    Optional ByRef cboExportOption As DrateTix.FMerge_LookUp = Nothing, Optional ByRef cboImportOption As DrateTix.FMerge_LookUp = Nothing, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
         Dim sqlParameterGrpCode, sqlParameterCurrentBatch, sqlParameterFormName As SqlParameter
         Dim dtst As DataSet
         Dim dtab As DataTable

@@ -607,6 +607,19 @@ Public Class clsBatchAdvIntercoAssoUnrealProfErrT : Inherits clsData
     End Function
 
     ''' <summary>
+    ''' The error tracking screen hands one flag more, before the two reference flags; it gets the
+    ''' combined-error result, which the screen passes on to gs_ProcessReport as bCompineError.
+    ''' </summary>
+    Public Sub gs_ProcessData(ByRef sFinAdvIntercoAssoCode As String, ByRef bIsAllEntity As Boolean, ByRef sEntityCode1 As String, ByRef sEntityCode2 As String, _
+                              ByRef cboPeriod As FMerge_LookUp, ByRef lDataSet As DataSet, ByRef bNoJournal As Boolean, ByRef bMultipleJournal As Boolean, _
+                              ByRef bCompineError As Boolean, ByRef bJEGroupDiff As Boolean, ByRef bJEAggregateOneDiff As Boolean, ByRef bNoError As Boolean, _
+                              ByRef blnContinue As Boolean, ByRef bCompineErrorReport As Boolean, ByRef bIsEntity1Reference As Boolean, ByRef bIsEntity2Reference As Boolean)
+        gs_ProcessData(sFinAdvIntercoAssoCode, bIsAllEntity, sEntityCode1, sEntityCode2, cboPeriod, lDataSet, bNoJournal, bMultipleJournal, bCompineError, _
+                       bJEGroupDiff, bJEAggregateOneDiff, bNoError, blnContinue, bIsEntity1Reference, bIsEntity2Reference)
+        bCompineErrorReport = bCompineError
+    End Sub
+
+    ''' <summary>
     ''' This runs the check for one transaction and the selected period. The flags and the Summary,
     ''' Multiple and Single tables are returned through the ByRef arguments. Any exception sets
     ''' blnContinue False.
@@ -711,16 +724,16 @@ Public Class clsBatchAdvIntercoAssoUnrealProfErrT : Inherits clsData
     ''' <summary>
     ''' This exports the three tables to an .xls in sLocation, reopens it, adds a header to the
     ''' error list, renames the sheets and removes the ones the flags make irrelevant. Failures are
-    ''' returned through blnContinue and sErrorMsg, never thrown.
+    ''' returned through blnContinue and sErrorMsg, never thrown; the result is blnContinue.
     ''' </summary>
-    Public Sub gs_ProcessReport(ByRef lDataSet As DataSet, _
+    Public Function gs_ProcessReport(ByRef lDataSet As DataSet, _
                                 ByRef sIntercoDescription As String, _
                                 ByRef sLocation As String, _
                                 ByRef cboPeriod As FMerge_LookUp, _
                                 ByRef bNoJournal As Boolean, _
                                 ByRef bMultipleJournal As Boolean, _
                                 ByRef bCompineError As Boolean, _
-                                ByRef blnContinue As Boolean, ByRef sErrorMsg As String)
+                                ByRef blnContinue As Boolean, ByRef sErrorMsg As String) As Boolean
         Dim xlApplication As New Microsoft.Office.Interop.Excel.Application
         Dim xlWorkBook As Microsoft.Office.Interop.Excel.Workbook
         Dim reportViewer As ReportViewer
@@ -889,6 +902,7 @@ Public Class clsBatchAdvIntercoAssoUnrealProfErrT : Inherits clsData
             xlApplication.DisplayAlerts = False
             gf_KillExcelProcess(xlApplication, xlWorkBook)
         End Try
-    End Sub
+        Return blnContinue
+    End Function
 
 End Class

@@ -138,7 +138,7 @@ Public Class clsCommonCode
     ''' is passed empty it is filled with the period code resolved from CurrentYear and
     ''' CurrentPeriod, and the caller sees that value.
     ''' </summary>
-    Public Function gf_ValidateEffectiveCOA(ByRef cboEffectivePeriod As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef txtEffectiveYear As FMerge_TextBox, ByRef sFormPeriod As String, ByRef sErrorMsg As String) As Boolean
+    Public Function gf_ValidateEffectiveCOA(ByRef cboEffectivePeriod As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef txtEffectiveYear As FMerge_TextBox, Optional ByRef sFormPeriod As String = "", Optional ByRef sErrorMsg As String = "") As Boolean
         Try
             Dim bBoolean As Boolean = True
 
@@ -1936,5 +1936,11 @@ Public Class clsCommonCode
     ''' </summary>
     Private Function pf_EscapeQuote(ByVal oValue As Object) As String
         Return Convert.ToString(oValue).Replace("'", "''")
+    End Function
+    ''' <summary>
+    ''' The key a grid cell carries in its Tag (the level 2 code of a comparing tool row), or "".
+    ''' </summary>
+    Public Function gs_GetCode(ByVal dgvCell As DataGridViewCell) As String
+        Return IsDBStrNull(dgvCell.Tag)
     End Function
 End Class

@@ -174,8 +174,8 @@ Public Class clsInvTranAgrCodeSetup
     ' -----------------------------------------------------------------------------
     Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, _
                                     ByRef sDescription As String, _
-                                    ByRef bFromBatch As Boolean, _
-                                    ByRef sFormName As String) As Boolean
+                                    Optional ByRef bFromBatch As Boolean = True, _
+                                    Optional ByRef sFormName As String = "") As Boolean
         Dim dsData As New DataSet
         Dim paramFinCode As New Data.SqlClient.SqlParameter("@Fin_AggregateCode", SqlDbType.Int)
         Dim paramGroupCode As New Data.SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)

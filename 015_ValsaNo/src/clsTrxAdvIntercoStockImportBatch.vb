@@ -116,7 +116,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch : Inherits clsData
     ''' Binds the group's entities, sorted by Description then GroupName, and appends the FileName,
     ''' Progress, Status and Select columns that the validation and copy checks read by name.
     ''' </summary>
-    Public Function gf_dgvInitialize(ByRef dgvSummary As FMerge_DataGridViewEntry, ByRef IEntityType As Integer) As Boolean
+    Public Function gf_dgvInitialize(ByRef dgvSummary As FMerge_DataGridViewEntry, Optional ByRef IEntityType As Integer = 0) As Boolean
         Dim dsEntity As DataSet
         Dim dtEntity As DataTable
         Dim pGroupCode, pIEntityType As SqlParameter

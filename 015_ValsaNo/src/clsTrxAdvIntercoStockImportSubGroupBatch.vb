@@ -45,6 +45,11 @@ Public Class clsTrxAdvIntercoStockImportSubGroupBatch
 
     End Function
 
+    ''' <summary>The sub group screen's checks are those of the stock import batch.</summary>
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef blnIsSubGroup As Boolean, Optional ByRef rbtnImport As RadioButton = Nothing, Optional ByRef cboExportOption As DrateTix.FMerge_LookUp = Nothing, Optional ByRef cboImportOption As DrateTix.FMerge_LookUp = Nothing, Optional ByRef txtLocation As DrateTix.FMerge_TextBox = Nothing, Optional ByVal sType As String = "Save") As Boolean
+        Return pclsTrxAdvIntercoStockImportBatch.gf_Validate(ErrorProvider, dgvDetail, cboBatch, cboPeriod, blnIsSubGroup, rbtnImport, cboExportOption, cboImportOption, txtLocation, sType)
+    End Function
+
 
     ''' <summary>
     ''' Every early exit writes its reason into the Status cell before it returns. A row whose

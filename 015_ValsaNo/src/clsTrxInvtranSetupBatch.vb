@@ -1171,7 +1171,7 @@ Public Class clsTrxInvtranSetupBatch
                                        ByRef cboEntity As DrateTix.FMerge_LookUp,
                                 ByRef dtpDate As FMergeControl.FMerge_DatePicker, ByRef sAggregateCode As String,
                                        ByRef cboPeriod As DrateTix.FMerge_LookUp,
-                                       ByRef W_Type As String, Optional ByRef sJournalNo As String = "",
+                                       Optional ByRef W_Type As String = "", Optional ByRef sJournalNo As String = "",
                                        Optional ByRef CheckBatch As Boolean = False, Optional ByRef sFinJournalCode As String = "") As Boolean
         Try
             gf_ReversePrevJournal_SupportSchedule = True
@@ -1426,7 +1426,7 @@ Public Class clsTrxInvtranSetupBatch
     ''' Save and delete rights are both checked against "AdvInterCoTrans", so the setup and
     ''' associate forms share one set of rights.
     ''' </summary>
-    Public Function gf_ValidateUserSecurities(ByRef blnIsSave As Boolean) As Boolean
+    Public Function gf_ValidateUserSecurities(Optional ByRef blnIsSave As Boolean = True) As Boolean
         Try
             gf_ValidateUserSecurities = True
             If blnIsSave Then

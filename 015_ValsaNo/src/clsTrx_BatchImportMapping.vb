@@ -10,7 +10,7 @@ Public Class clsTrx_BatchImportMapping
     ''' Shows only columns 1 to 4 of the map result grid and hides the row headers. cboBatch is not
     ''' read.
     ''' </summary>
-    Public Function gf_InitializeMapResult(ByRef dgvCOAMapResult As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp) As Boolean
+    Public Overloads Function gf_InitializeMapResult(ByRef dgvCOAMapResult As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp) As Boolean
         Try
             With dgvCOAMapResult
                 .SuspendLayout()
@@ -53,7 +53,7 @@ Public Class clsTrx_BatchImportMapping
     ''' blnDetail is set, every ticked row needs a file name. The first failure stops the check and
     ''' is shown on its control or cell.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatchName As DrateTix.FMerge_LookUp, Optional ByVal blnDetail As Boolean = True, Optional ByVal Type As String = "Save") As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatchName As DrateTix.FMerge_LookUp, Optional ByVal blnDetail As Boolean = True, Optional ByVal Type As String = "Save") As Boolean
         Try
             Dim intCount As Integer
             Dim intRow, indRow As Integer
@@ -122,7 +122,7 @@ Public Class clsTrx_BatchImportMapping
     ''' Checks the import folder: the folder must exist and the path must not be blank. Returns
     ''' False if an exception is raised.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtLocation As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtLocation As DrateTix.FMerge_TextBox) As Boolean
         Try
             ErrorProvider.Clear()
             gf_Validate = True
@@ -148,7 +148,7 @@ Public Class clsTrx_BatchImportMapping
     ''' controls, so throwaway controls are filled from the grid row. An unticked row returns False
     ''' without touching its Status or Progress.
     ''' </summary>
-    Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef strDirectory As String, ByVal cboPeriod As DrateTix.FMerge_LookUp, ByRef intRow As Integer, ByRef blnReImport As Boolean, ByRef dgvMapResult As DrateTix.FMerge_DataGridViewEntry, ByRef cboEffectivePeriod As DrateTix.FMerge_LookUp, ByRef txtEffectiveYear As DrateTix.FMerge_TextBox, ByRef chkEffectiveCOA As CheckBox) As Boolean
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef strDirectory As String, ByVal cboPeriod As DrateTix.FMerge_LookUp, ByRef intRow As Integer, ByRef blnReImport As Boolean, ByRef dgvMapResult As DrateTix.FMerge_DataGridViewEntry, ByRef cboEffectivePeriod As DrateTix.FMerge_LookUp, ByRef txtEffectiveYear As DrateTix.FMerge_TextBox, ByRef chkEffectiveCOA As CheckBox) As Boolean
         Try
             Dim cboEntity As New DrateTix.FMerge_LookUp
             Dim cboCurrencyID As New DrateTix.FMerge_LookUp
@@ -263,7 +263,7 @@ Public Class clsTrx_BatchImportMapping
     ''' optional effective COA and the audit entries are written, all before a single commit. A
     ''' False return leaves the reason in the row's Status cell.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef strDirectory As String, ByRef intRow As Integer, ByRef dgvMapResult As DrateTix.FMerge_DataGridViewEntry, ByRef blnIncludeSegment As Boolean, ByRef sFormName As String, ByRef chkEffectiveCOA As CheckBox, ByRef cboEffectivePeriod As DrateTix.FMerge_LookUp, ByRef txtYearLock As DrateTix.FMerge_TextBox) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef strDirectory As String, ByRef intRow As Integer, ByRef dgvMapResult As DrateTix.FMerge_DataGridViewEntry, ByRef blnIncludeSegment As Boolean, ByRef sFormName As String, ByRef chkEffectiveCOA As CheckBox, ByRef cboEffectivePeriod As DrateTix.FMerge_LookUp, ByRef txtYearLock As DrateTix.FMerge_TextBox) As Boolean
         Dim strMessage As String = ""
         Try
             Dim cboEntity As New DrateTix.FMerge_LookUp
@@ -481,7 +481,7 @@ Public Class clsTrx_BatchImportMapping
     ''' a workbook and always saves the effective COA, with no checkbox. Errors are reported on
     ''' btnMapAdd, and both audit entries are logged as Upload.
     ''' </summary>
-    Public Function gf_SaveRecord(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef dtblMapping As DataTable, ByRef btnMapAdd As System.Windows.Forms.Button, ByRef cboEffectivePeriod As DrateTix.FMerge_LookUp, ByRef txtYearLock As DrateTix.FMerge_TextBox, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_SaveRecord(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef dtblMapping As DataTable, ByRef btnMapAdd As System.Windows.Forms.Button, ByRef cboEffectivePeriod As DrateTix.FMerge_LookUp, ByRef txtYearLock As DrateTix.FMerge_TextBox, ByRef sFormName As String) As Boolean
         Try
             gf_SaveRecord = True
             ErrorProvider.Clear()

@@ -7,7 +7,7 @@ Public Class clsTrx_BatchImportTB
     Dim pclsWProcessOBTB As New FMergeBusiness.clsWProcessOBTB
     Private lExcelDataset As DataSet
 
-    Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                             ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                             ByRef strDirectory As String, ByRef intRow As Integer, ByRef sFormName As String, ByRef chkAutoPostEquityMV As CheckBox, ByRef blnTBRawData As Boolean) As Boolean
         Dim cboEntityTB As New DrateTix.FMerge_LookUp
@@ -521,7 +521,7 @@ Public Class clsTrx_BatchImportTB
         End Try
     End Sub
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef strDirectory As String, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef strDirectory As String, _
                                                     ByVal cboPeriod As DrateTix.FMerge_LookUp, _
                                                     ByRef intRow As Integer, ByRef blnReImport As Boolean, ByRef blnTBRawData As Boolean) As Boolean
         Try
@@ -609,7 +609,7 @@ Public Class clsTrx_BatchImportTB
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sFormName As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef sFormName As String) As Boolean
         Try
             Dim cboEntity As New DrateTix.FMerge_LookUp
             Dim nmdClosingRate As New DrateTix.FMerge_NumberBox
@@ -651,7 +651,7 @@ Public Class clsTrx_BatchImportTB
         End Try
     End Function
 
-    Public Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridViewEntry, _
+    Public Overloads Function gf_IntializeForm(ByRef dgvSummary As DrateTix.FMerge_DataGridViewEntry, _
                                                    ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                                    ByRef lblFromPeriod As Label, _
                                                    ByRef cboBatch As DrateTix.FMerge_LookUp, _
@@ -800,7 +800,7 @@ Public Class clsTrx_BatchImportTB
         End Try
     End Function
 
-    Public Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
+    Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, _
                                     ByRef rbtnExcelFile As RadioButton, _
                                     ByRef rbtnTBRawData As RadioButton, _
                                     ByRef rbtnSubGroup As RadioButton, _

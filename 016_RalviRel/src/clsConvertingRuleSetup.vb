@@ -104,7 +104,7 @@ Public Class clsConvertingRuleSetup : Inherits clsData
     ''' bSameYear True uses the standard period lookup. False loads the periods of sYear through a
     ''' stored procedure, picks the return column by year type and disables the combo.
     ''' </summary>
-    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, ByRef bSameYear As Boolean, ByRef sYear As String) As Boolean
+    Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label, Optional ByRef bSameYear As Boolean = True, Optional ByRef sYear As String = "") As Boolean
         Try
             If bSameYear = True Then
                 If Not cboPeriod Is Nothing Then
