@@ -181,7 +181,7 @@ Partial Public Class Trx_Interco
                                     If .gf_ExportTemplate(sFileName, txtIntercoDesc, cboInvestingCo, cboEntity, chkIsGroup, cboAggregate, numPercentage, _
                                          cboAllocateSegment, txtAggregate, numTracehold, chkSegment, ChkReminder, chkAutoReversal, chkReclassType, _
                                          cboSegmentAllocateVariance, dgDetailEntry, dgCOASelect, dgCOALedger, dgCOAExclude, dgCOAJournal, txtRemarks, chkRevenueEntitySegment) Then
-                                        gclsError.gf_ErrorHandler(FMergeBusiness.clsError.resourcesError.GetString("ExportSuccess"), MessageBoxButtons.OK, MessageBoxIcon.Information, False)
+                                        gclsError.gf_ErrorHandler(FMergeBusiness.clsError.resourcesError.GetString("ExportSuccess"), MessageBoxButtons.OK, MessageBoxIcon.Information, True)
                                     End If
                                 End With
                             End If

@@ -188,19 +188,8 @@ Partial Public Class Trx_Interco
                         row.Cells(2).Tag = clsExtended.IsDBNumberNull(.Rows(i)("Fin_COA_Code"))
                         row.Cells(3).Tag = clsExtended.IsDBNumberNull(.Rows(i)("Fin_COA_Code"))
 
-                        If clsExtended.IsDBNumberNull(.Rows(i)("ExcludeAllCode")) <> 0 Then
-                            row.Cells(4).Value = True
-                            row.Cells(2).ReadOnly = True
-                            row.Cells(2).Style.BackColor = Color.LightGray
-                            row.Cells(3).ReadOnly = True
-                            row.Cells(3).Style.BackColor = Color.LightGray
-                        Else
-                            row.Cells(4).Value = False
-                            row.Cells(2).ReadOnly = False
-                            row.Cells(2).Style.BackColor = Color.White
-                            row.Cells(3).ReadOnly = False
-                            row.Cells(3).Style.BackColor = Color.White
-                        End If
+                        row.Cells(4).Value = (clsExtended.IsDBNumberNull(.Rows(i)("ExcludeAllCode")) <> 0)
+                        Call ps_LockExcludeAccount(row, row.Cells(4).Value)
                     Next
                 End If
             End With
@@ -579,10 +568,7 @@ Partial Public Class Trx_Interco
                             dgrExcludeCOAEntity.Cells(4).Value = True
                             dgrExcludeCOAEntity.Cells(2).Value = ""
                             dgrExcludeCOAEntity.Cells(3).Value = ""
-                            dgrExcludeCOAEntity.Cells(2).ReadOnly = True
-                            dgrExcludeCOAEntity.Cells(2).Style.BackColor = Color.LightGray
-                            dgrExcludeCOAEntity.Cells(3).ReadOnly = True
-                            dgrExcludeCOAEntity.Cells(3).Style.BackColor = Color.LightGray
+                            Call ps_LockExcludeAccount(dgrExcludeCOAEntity, True)
                         Else
                             dgrExcludeCOAEntity.Cells(4).Value = False
                             dgrExcludeCOAEntity.Cells(2).Value = .Item("AccCode")
@@ -623,23 +609,25 @@ Partial Public Class Trx_Interco
                 End If
                 ' Column 4 excludes every account of the pair: the account cells are emptied,
                 ' locked and greyed.
+                Call ps_LockExcludeAccount(.Rows(e.RowIndex), .Item(4, e.RowIndex).Value = True)
                 If .Item(4, e.RowIndex).Value = True Then
-                    .Item(2, e.RowIndex).ReadOnly = True
-                    .Item(3, e.RowIndex).ReadOnly = True
-                    .Item(2, e.RowIndex).Style.BackColor = Color.LightGray
-                    .Item(3, e.RowIndex).Style.BackColor = Color.LightGray
                     .Item(2, e.RowIndex).Value = ""
                     .Item(2, e.RowIndex).Tag = ""
                     .Item(3, e.RowIndex).Value = ""
                     .Item(3, e.RowIndex).Tag = ""
-                Else
-                    .Item(2, e.RowIndex).ReadOnly = False
-                    .Item(3, e.RowIndex).ReadOnly = False
-                    .Item(2, e.RowIndex).Style.BackColor = Color.White
-                    .Item(3, e.RowIndex).Style.BackColor = Color.White
                 End If
             End If
         End With
+    End Sub
+
+    ''' <summary>
+    ''' Excluding all accounts of a pair locks and greys its account cells; otherwise they are open.
+    ''' </summary>
+    Private Sub ps_LockExcludeAccount(ByVal rowExclude As DataGridViewRow, ByVal blnExcludeAll As Boolean)
+        For iCell As Integer = 2 To 3
+            rowExclude.Cells(iCell).ReadOnly = blnExcludeAll
+            rowExclude.Cells(iCell).Style.BackColor = If(blnExcludeAll, Color.LightGray, Color.White)
+        Next
     End Sub
 
     Private Sub dgCOAExclude_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgCOAExclude.CellLeave

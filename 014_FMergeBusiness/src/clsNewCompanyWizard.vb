@@ -154,4 +154,142 @@ Partial Public Class clsNewCompanyWizard
             gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
+
+    ''' <summary>
+    ''' Sets the lookups the wizard shows before the group exists: the number of quarters of each
+    ''' financial year and the default currencies that gf_UpdateGroupProfile copies for the group.
+    ''' </summary>
+    Public Overloads Function gf_IntializeForm(ByRef cboCurrentQuater As FMerge_LookUp, ByRef cboPrvQuater As FMerge_LookUp, _
+                                               ByRef cboCurrency As FMerge_LookUp) As Boolean
+        Try
+            gf_IntializeForm = True
+            For Each cbo As FMerge_LookUp In New FMerge_LookUp() {cboCurrentQuater, cboPrvQuater}
+                With cbo
+                    .ConnectionString = strConnection
+                    .SetQuerry = "SELECT ParameterID, Description FROM M_SystemParameter WITH (NOLOCK)"
+                    .WhereClause = "WHERE ParameterType = 'Quater'"
+                    .ReturnValue = "Description"
+                End With
+            Next
+
+            With cboCurrency
+                .ConnectionString = strConnection
+                .SetQuerry = "SELECT Fin_CurrencyDefult_Main_Code, CurrencyCode, Description FROM M_Currency_Default_Main WITH (NOLOCK)"
+                .ReturnValue = "Description"
+            End With
+        Catch ex As Exception
+            gf_IntializeForm = False
+            gclsError.gf_ErrorHandler(ex)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Fills the default-account lookups with the accounts of the group gf_SaveRecord created.
+    ''' </summary>
+    Public Function gf_IntializeAccLookUp(ByVal ParamArray cboAcc() As FMerge_LookUp) As Boolean
+        Try
+            gf_IntializeAccLookUp = True
+            Dim prmGroupCode As New SqlClient.SqlParameter("@GroupCode", SqlDbType.NVarChar, 20)
+            prmGroupCode.Value = sGroupCode
+            Dim ds As DataSet = gf_ExecuteStoredProcedureDataSet(CommandType.Text, "SELECT Fin_COA_Code, COA_Code, Description FROM M_COA_LevelFour WITH (NOLOCK) WHERE GroupCode = @GroupCode ORDER BY COA_Code", prmGroupCode)
+            For Each cbo As FMerge_LookUp In cboAcc
+                cbo.ReturnValue = "Description"
+                cbo.LookupDataBinding = ds.Tables(0).Copy
+            Next
+        Catch ex As Exception
+            gf_IntializeAccLookUp = False
+            gclsError.gf_ErrorHandler(ex)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Creates the company: the group, its group entity, journal prefixes, budgets, both financial
+    ''' years, user access, segments, account types, cash flow categories, chart of accounts, cash
+    ''' flow transactions, report and ratio templates, TB converter sheets and SOCIE categories.
+    ''' Stops at the first step that fails and returns False; the steps already done stay.
+    ''' </summary>
+    Public Overloads Function gf_SaveRecord(ByRef txtCompanyName As FMerge_TextBox, ByRef txtCoShName As FMerge_TextBox, _
+                                            ByRef txtEntityName As FMerge_TextBox, ByRef txtEntityShortName As FMerge_TextBox, _
+                                            ByRef txtEntityID As FMerge_TextBox, ByRef txtCompRegNo As FMerge_TextBox, _
+                                            ByRef txtTotalShare As FMerge_NumberBox, ByRef dtpstart As DateTimePicker, _
+                                            ByRef dtpEntityDate As DateTimePicker, ByRef chkShowDetail As CheckBox, _
+                                            ByRef rbtnMovementRate As RadioButton, ByRef rbtnYTDRate As RadioButton, _
+                                            ByRef txtJournalPrefix As FMerge_TextBox, ByRef txtRunningNo As FMerge_NumberBox, _
+                                            ByRef chkIndustries As CheckBox, ByRef chkCustomerLocation As CheckBox, ByRef chkCustomerAssets As CheckBox, _
+                                            ByRef txtPrevFiscalYear As FMerge_TextBox, ByRef dtpPrevStartDate As DateTimePicker, _
+                                            ByRef dtpPrevEndDate As DateTimePicker, ByRef cboPrvQuater As FMerge_LookUp, _
+                                            ByRef txtCurrentFiscalYear As FMerge_TextBox, ByRef dtpCurrentStartDate As DateTimePicker, _
+                                            ByRef dtpCurrentEndDate As DateTimePicker, ByRef cboCurrentQuater As FMerge_LookUp, _
+                                            ByRef rbtnYear As RadioButton, ByRef rbtnQuarter As RadioButton, ByRef rbtnMonth As RadioButton, _
+                                            ByRef rbtnTransYear As RadioButton, ByRef rbtnTransQuarter As RadioButton, ByRef rbtnTransPeriod As RadioButton, _
+                                            ByRef ProgressBarSetup As ProgressBar, ByRef lblStatus As Label) As Boolean
+        Try
+            ProgressBarSetup.Maximum = 14
+            ProgressBarSetup.Value = 0
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Create Company ....")
+            ' The new group's code goes into the field sGroupCode, which the later steps read.
+            If Not pf_CreateNewGroup(txtCompanyName, sGroupCode, chkIndustries, chkCustomerLocation, chkCustomerAssets, rbtnYear, rbtnQuarter, rbtnMonth, _
+                                     rbtnTransYear, rbtnTransQuarter, rbtnTransPeriod) Then Return False
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Create Entity ....")
+            If Not pf_CreateNewEntityMain(sGroupCode, txtCompanyName, txtCoShName, txtEntityName, txtEntityShortName, dtpstart, txtTotalShare.Text, _
+                                          dtpEntityDate, chkShowDetail.Checked, rbtnMovementRate, rbtnYTDRate, txtEntityID, txtCompRegNo) Then Return False
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Create Journal Prefix ....")
+            If Not pf_CreateNewJournalPrefix(sGroupCode, txtJournalPrefix, txtRunningNo) Then Return False
+            If Not pf_CreateNewJournalDisposal(sGroupCode, txtJournalPrefix, txtRunningNo) Then Return False
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Create Budget ....")
+            If Not pf_CreateDefaultBudget(sGroupCode) Then Return False
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Create Financial Period ....")
+            If Not pf_CreateSystemPeriod(sGroupCode, txtPrevFiscalYear, dtpPrevStartDate, dtpPrevEndDate, cboPrvQuater) Then Return False
+            If Not pf_CreateSystemPeriod(sGroupCode, txtCurrentFiscalYear, dtpCurrentStartDate, dtpCurrentEndDate, cboCurrentQuater) Then Return False
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Assign User Group ....")
+            If Not pf_AssignUserGroup(sGroupCode) Then Return False
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Create Segment ....")
+            If Not pf_CreateIndustries(sGroupCode) Then Return False
+            If Not pf_CreateNewGroupExtra() Then Return False
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Create Account Type ....")
+            If Not pf_CreateAccountType(sGroupCode, chkIndustries, chkCustomerLocation, chkCustomerAssets) Then Return False
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Create Cash Flow Category ....")
+            If Not pf_CreateMainCategory(sGroupCode) Then Return False
+            If Not pf_CreateSubCategory(sGroupCode) Then Return False
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Create Chart of Accounts ....")
+            If Not pf_CreateCOALevelOne(sGroupCode) Then Return False
+            If Not pf_CreateCOALevelTwo(sGroupCode) Then Return False
+            If Not pf_CreateCOALevelThree(sGroupCode) Then Return False
+            If Not pf_CreateCOALevelFour(sGroupCode) Then Return False
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Create Cash Flow Transaction ....")
+            If Not pf_CreateTransactionHeader(sGroupCode) Then Return False
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Create Report Template ....")
+            If Not pf_CustomizeMain() Then Return False
+            If Not pf_RatioMain() Then Return False
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Create TB Converter ....")
+            If Not pf_CreateTBConverterWorksheetname(sGroupCode) Then Return False
+
+            ps_ShowStatus(ProgressBarSetup, lblStatus, "Create SOCIE Category ....")
+            If Not gf_SOCIE_Category() Then Return False
+
+            Return True
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
+        End Try
+    End Function
+
+    Private Sub ps_ShowStatus(ByRef ProgressBarSetup As ProgressBar, ByRef lblStatus As Label, ByVal sStatus As String)
+        ProgressBarSetup.Increment(1)
+        lblStatus.Text = sStatus
+        Application.DoEvents()
+    End Sub
 End Class

@@ -381,7 +381,7 @@ Partial Public Class clsWProcessOBTB
                         If gf_AuditTrialInsert(sFormName, sPreAcqType, Format(dtDate.Value, "dd MMM yyyy"), sPercentage, "", "", "", "", cboEntity.Text.Trim, "", "", "", "", "", "Delete", True, "") = False Then
                             gf_RollbackTrans()
                             gf_DeleteSelectedPreAcq = False
-                            gclsError.gf_ErrorHandler("Deletion of records fail", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                            gclsError.gf_ErrorHandler("Deletion of records fail", MessageBoxButtons.OK, MessageBoxIcon.Warning, True)
                             Exit Function
                         End If
                         ' New acquisitions clear the TB, forex TB and acquisition cost. Other

@@ -28,7 +28,7 @@ Partial Public Class Trx_CFReconWorkingTool
     End Sub
 
     ''' <summary>
-    ''' Shared by the opening-cash and closing-cash buttons. Callers pair 2000 with the
+    ''' Shared by the opening-cash, closing-cash and non-cash (1000) buttons. Callers pair 2000 with the
     ''' beginning-of-period title and 3000 with the end-of-period title, and the title also becomes
     ''' the window caption with " report" appended.
     ''' </summary>
@@ -76,7 +76,7 @@ Partial Public Class Trx_CFReconWorkingTool
 
 
 #Region "Statement of Profit or Loss"
-    Private Sub btnSOCFProfit_Click(ByVal sender As System.Object)
+    Private Sub btnSOCFProfit_Click(ByVal sender As System.Object) Handles btnSOCFProfit.Click
         Try
             ' The report form is loaded at run time from ObreRix.exe in the application
             ' startup folder, so that file must sit beside this one.
@@ -110,7 +110,7 @@ Partial Public Class Trx_CFReconWorkingTool
 
 #Region "Statement of cash flows"
 
-    Private Sub btnSOCFEffect_Click(ByVal sender As System.Object)
+    Private Sub btnSOCFEffect_Click(ByVal sender As System.Object) Handles btnSOCFEffect.Click
         Try
             If pclsTrxCFReconWorkingTool.gf_Validate(ErrorProvider, cboOptionType, cboGroup, cboEntity, cboPeriod, tabCFReconWorking) = False Then
                 Exit Sub
@@ -149,7 +149,7 @@ Partial Public Class Trx_CFReconWorkingTool
 
 #End Region
 
-    Private Sub btnProcess_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnProcess_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProcess.Click
         ErrorProvider.Clear()
         ' The view-rights check for "CashFlowRpt" and the current user group runs before any field
         ' validation, so users without rights get no error marks.
@@ -179,7 +179,7 @@ Partial Public Class Trx_CFReconWorkingTool
     ''' Checking Exclude All ticks and locks all nine intercompany boxes. Unchecking it clears and
     ''' unlocks them all, so earlier individual choices are lost.
     ''' </summary>
-    Private Sub chkExcludeAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkExcludeAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkExcludeAll.CheckedChanged
         Try
             If chkExcludeAll.Checked = True Then
                 chkIntercoCF1.Checked = True
@@ -226,7 +226,7 @@ Partial Public Class Trx_CFReconWorkingTool
         End Try
     End Sub
 
-    Private Sub chkHideWODiscrepancy_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkHideWODiscrepancy.CheckedChanged
+    Private Sub chkHideWODiscrepancy_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkHideWODiscrepancy.CheckedChanged, cboSortBy.TextChanged
         ErrorProvider.Clear()
         ' bIsLoadForm suppresses the grid rebuild while the form is loading, when this box may
         ' change during setup.

@@ -912,7 +912,7 @@ Public Class clsBatchRptIntercoDetails
                 Else
                     ' An empty first table only shows a message, and the method still returns
                     ' True.
-                    gclsError.gf_ErrorHandler("No data to process", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    gclsError.gf_ErrorHandler("No data to process", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
                 End If
             End If
             gf_ProcessReport = True

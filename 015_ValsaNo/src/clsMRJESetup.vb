@@ -504,7 +504,7 @@ UnHappyEnding:
             ' Any positive count from the procedure blocks the delete and shows the LevelThreeFour
             ' message.
             If iCount > 0 Then
-                gclsError.gf_ErrorHandler(clsError.resourcesError.GetString("LevelThreeFour"), MessageBoxButtons.OK, MessageBoxIcon.Error, False)
+                gclsError.gf_ErrorHandler(clsError.resourcesError.GetString("LevelThreeFour"), MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 gf_Validate = False
                 Exit Function
             End If

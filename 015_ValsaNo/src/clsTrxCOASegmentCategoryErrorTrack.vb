@@ -166,7 +166,7 @@ Public Class clsTrxCOASegmentCategoryErrorTrack
                         Else
                             ' An empty result is an information message, not a failure, so the
                             ' function still returns True.
-                            gclsError.gf_ErrorHandler(resourcesError.GetString("NoCOASegmentCategoryError"), MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            gclsError.gf_ErrorHandler(resourcesError.GetString("NoCOASegmentCategoryError"), MessageBoxButtons.OK, MessageBoxIcon.Information, True)
                         End If
                     End With
                 End If

@@ -293,6 +293,51 @@ Partial Public Class W_AcquisitionGoodwill
         WizardStep0.NextTo(WizardCOA)
         WizardStep0.IsCancel = True
     End Sub
+
+    ''' <summary>
+    ''' Reverses the earlier support schedule, then saves the goodwill result, the acquisition
+    ''' trial balance and the controlling stake premium in one transaction. The audit trail is
+    ''' written after the commit, and the wizard closes.
+    ''' </summary>
+    Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Try
+            If clsData.gf_ValidateAllowProcessForm("GrpRestructuring", clsData.UserGroupId) = False Then
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+
+            ' Each save starts a new goodwill main record.
+            GoodWillCode = 0
+            Dim chkBox As New CheckBox
+            chkBox.Checked = False
+
+            clsConnection.gf_BeginTrans()
+            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePrevious_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkBox, Me.Name, False)
+
+            With pclsWPiecemealAcquisitionGoodwill
+                .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, _
+                                 GoodWillCode, dtpDate, intGoodwillCOACode, numGoodwillAmt, numGoodwillRate, numGoodwillForexAmt, _
+                                 0, 0, 0, 0, 0, 0, _
+                                 cboGroup.Text("Fin_Entity_Main_Code"), txtAggregateCode2.Text, False, "", 0)
+                ' The acquisition trial balance is kept as "NewAcq", or "AddAcq" for the piecemeal method.
+                .gf_SaveGoodwill(dgAcquisitionII, IIf(Me.Text.ToLower.Contains("piecemeal"), "AddAcq", "NewAcq"), cboPeriod, cboEntity, Me.Name, _
+                                 numInvestmentCost, numPercentage, 0, GoodWillCode, dtpDate)
+                .gf_SaveGoodwill(CStr(GoodWillCode), clsExtended.IsDBNumberNull(numControllingStakePremium.Text))
+            End With
+            clsConnection.gf_CommitTrans()
+
+            Dim pdatPeriodOfFrom As String = ""
+            Dim pdatPeriodOfTo As String = ""
+            clsExtended.gs_RetrieveFinancialYearNPeriod(cboPeriod.Text("Fin_Period_Code"), pdatPeriodOfFrom, pdatPeriodOfTo)
+            If clsExtended.gf_AuditTrialInsert(Me.Name, "", "", "", txtAggregateCode2.Text, "", "", cboGroup.Text, cboEntity.Text, "", "", pdatPeriodOfFrom, pdatPeriodOfTo, "", "Process Data", False, "") = False Then
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+            Me.Close()
+        Catch ex As Exception
+
+        End Try
+    End Sub
 #End Region
 
 End Class

@@ -499,6 +499,63 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
         WizardStep0.NextTo(Me.WizardCOA)
         WizardStep0.IsCancel = True
     End Sub
+    '-----------------------------------------------------------------------------------------------------------------------------------------
+    ' Procedure:    WizardProgress_CloseFromNext
+    ' Description:  Close from Next button: reverse the earlier journal, save the result and hand it to the journal entry screen
+    '-----------------------------------------------------------------------------------------------------------------------------------------
+    Private Sub WizardProgress_CloseFromNext(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Try
+            ErrorProvider.Clear()
+            WizardProgress.IsValidating = True
+
+            If clsData.gf_ValidateAllowProcessForm("ImportTBSubGrp", clsData.UserGroupId) = False Then
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+            ' Rows with both totals at zero leave nothing to post.
+            If dgResult.RowCount > 0 Then
+                If clsExtended.IsDBNumberNull(txtTotalDebit.Text) = 0 And clsExtended.IsDBNumberNull(txtTotalCredit.Text) = 0 Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
+            End If
+
+            GoodWillCode = 0
+            ' This wizard has no group option, so an unticked box stands for it.
+            Dim chkIsGroup As New CheckBox
+            chkIsGroup.Checked = False
+            Dim Postpone As String = ""
+            Dim strCurrency As String = ""
+
+            clsConnection.gf_BeginTrans()
+            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkIsGroup, Me.Name, Postpone, False, strCurrency)
+            pclsWPiecemealAcquisitionGoodwill.gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, Nothing, numPercentage, 0, GoodWillCode, dtpDate, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, 0, 0, 0, 0, 0, 0, CInt(cboGroup.Text("Fin_Entity_Main_Code")), txtAggregateCode2.Text, chkIsGroup.Checked, "", 0)
+            clsConnection.gf_CommitTrans()
+
+            If dgResult.RowCount > 0 Then
+                Dim FiscalYear As String = ""
+                Dim FiscalPeriod As String = ""
+                clsExtended.gs_RetrieveFinancialYearNPeriod(cboPeriod.Text("Fin_Period_Code"), FiscalYear, FiscalPeriod)
+                If clsExtended.gf_AuditTrialInsert(Me.Name, "", "", "", txtAggregateCode2.Text, "", "", cboGroup.Text, cboEntity.Text, "", "", FiscalYear, FiscalPeriod, "", "Process Data", False, "") = False Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
+
+                ' The result goes to the journal entry screen, loaded late-bound from the main program.
+                Dim n As New System.Reflection.AssemblyName
+                n.CodeBase = Application.StartupPath & "\ObreRix.exe"
+                Dim t As Type = System.Reflection.Assembly.Load(n).GetType("ObreRix.Trx_JournalEntry", True, True)
+                If Not t Is Nothing Then
+                    Dim obj As Form = DirectCast(Activator.CreateInstance(t), Form)
+                    obj.StartPosition = FormStartPosition.CenterScreen
+                    CallByName(obj, "gf_LoadWizardResult", CallType.Method, _
+                            New Object() {dgResult, cboEntity, cboGroup, dtpDate, txtAggregateCode2.Text, chkIsGroup.Checked, False, False, True, "", Postpone, False, strCurrency})
+                    Me.Close()
+                End If
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
 
 
 End Class

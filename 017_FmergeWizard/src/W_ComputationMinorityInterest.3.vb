@@ -306,6 +306,242 @@ Partial Public Class W_ComputationMinorityInterest
 
     End Sub
 
+    Private Sub WizardInvestment_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardInvestment.CloseFromBack
+        WizardStep0.NextTo(WizardShareIssue) : WizardStep0.IsCancel = True
+    End Sub
+
+    Private Sub WizardInvestment_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardInvestment.ShowFromNext
+        Try
+            ' Loaded only once, so going Back and Next again keeps the user's ticks.
+            If dgInvestment.RowCount > 0 Then Exit Sub
+            pclsTrxEntity.gf_IntializeForm(dgInvestment, cboEntity, cboGroup, "", False, False)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WizardInvestment_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardInvestment.CloseFromNext
+        Try
+            ' Costs may be zero but not negative; shares purchased must be above zero.
+            If clsExtended.IsDBNumberNull(numCost.Text) < 0 Then
+                ErrorProvider.SetError(numCost, clsError.resourcesError.GetString("PositiveCost"))
+                WizardInvestment.IsValidating = False
+            ElseIf clsExtended.IsDBNumberNull(numInvestmentCost.Text) < 0 Then
+                ErrorProvider.SetError(numInvestmentCost, clsError.resourcesError.GetString("PositiveCost"))
+                WizardInvestment.IsValidating = False
+            ElseIf clsExtended.IsDBNumberNull(numSharePurchase.Text) <= 0 Then
+                ErrorProvider.SetError(numSharePurchase, clsError.resourcesError.GetString("InvalidtxtNoofShare"))
+                WizardInvestment.IsValidating = False
+            Else
+                WizardInvestment.IsValidating = True
+                WizardStep0.NextTo(WizardAcquisitionI) : WizardStep0.IsCancel = True
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WizardAcquisitionI_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardAcquisitionI.ShowFromNext
+        Try
+            If dgAcquisitionI.RowCount > 0 Then Exit Sub
+            pclsWProcessOBTB.gf_RetrieveAvailablePreAcq(dgAcquisitionI, cboEntity, "New")
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WizardAcquisitionI_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionI.CloseFromBack
+        WizardStep0.NextTo(WizardInvestment) : WizardStep0.IsCancel = True
+    End Sub
+
+    ''' <summary>
+    ''' Exactly one acquisition trial balance must be ticked.
+    ''' </summary>
+    Private Sub WizardAcquisitionI_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionI.CloseFromNext
+        Try
+            Dim intCountSelect As Integer = 0
+            For intRow As Integer = 0 To dgAcquisitionI.RowCount - 1
+                If CBool(dgAcquisitionI.Rows(intRow).Cells("Select").Value) Then intCountSelect += 1
+            Next
+            If intCountSelect <> 1 Then
+                ErrorProvider.SetError(dgAcquisitionI, clsError.resourcesError.GetString("W_AcquisitionGoodWillTB"))
+                WizardAcquisitionI.IsValidating = False
+            Else
+                WizardAcquisitionI.IsValidating = True
+                WizardStep0.NextTo(WizardAcquisitionII) : WizardStep0.IsCancel = True
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Loads the trial balance of the ticked row at its acquisition rate while the grid is empty;
+    ''' a later tick change reloads it through dgAcquisitionI_CellValidated.
+    ''' </summary>
+    Private Sub WizardAcquisitionII_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardAcquisitionII.ShowFromNext
+        Try
+            If dgAcquisitionII.Rows.Count > 0 Then Exit Sub
+            Dim Acq_Date As New DateTimePicker
+            Dim sPreAcqType As String = ""
+            Dim strAcqEntityCode As String = ""
+            For intRow As Integer = 0 To dgAcquisitionI.RowCount - 1
+                If CBool(dgAcquisitionI.Rows(intRow).Cells("Select").Value) Then
+                    Acq_Date.Value = CDate(dgAcquisitionI.Rows(intRow).Cells("Trx_Date").Value)
+                    sPreAcqType = CStr(dgAcquisitionI.Rows(intRow).Cells("PreAcqType").Value)
+                    strAcqEntityCode = CStr(dgAcquisitionI.Rows(intRow).Cells("EntityHistoryCode").Value)
+                    Exit For
+                End If
+            Next
+            If sPreAcqType <> "" Then
+                pclsWAcquisitionGoodwill.gf_IntializeForm(cboEntity, Acq_Date, sPreAcqType, numAcqRate)
+            End If
+            pclsWProcessOBTB.gf_WizardAcqInitialize(dgAcquisitionII, cboEntity, Acq_Date, sPreAcqType, clsExtended.IsDBNumberNull(numAcqRate.Text), "", strAcqEntityCode)
+            With dgAcquisitionII
+                .Columns("Rate").ReadOnly = True
+                .Columns("Debit").ReadOnly = True
+                .Columns("Credit").ReadOnly = True
+            End With
+            Acq_Date.Dispose()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WizardAcquisitionII_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionII.CloseFromBack
+        WizardStep0.NextTo(WizardAcquisitionI) : WizardStep0.IsCancel = True
+    End Sub
+
+    Private Sub WizardAcquisitionII_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionII.CloseFromNext
+        Try
+            ErrorProvider.Clear()
+            ' The acquisition rate must be a positive number, and the trial balance must have rows.
+            If clsExtended.IsDBNumberNull(numAcqRate.Text) = 0 Then
+                ErrorProvider.SetError(numAcqRate, clsError.resourcesError.GetString("InvalidForex"))
+                WizardAcquisitionII.IsValidating = False
+            ElseIf clsExtended.IsDBNumberNull(numAcqRate.Text) < 0 Then
+                ErrorProvider.SetError(numAcqRate, clsError.resourcesError.GetString("PositiveAmtOnly"))
+                WizardAcquisitionII.IsValidating = False
+            ElseIf dgAcquisitionII.RowCount = 0 Then
+                ErrorProvider.SetError(dgAcquisitionII, clsError.resourcesError.GetString("W_AcquisitionGoodWillTB"))
+                WizardAcquisitionII.IsValidating = False
+            Else
+                WizardAcquisitionII.IsValidating = True
+                WizardStep0.NextTo(WizardCOA) : WizardStep0.IsCancel = True
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WizardCOA_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardCOA.CloseFromBack
+        WizardStep0.NextTo(WizardAcquisitionII) : WizardStep0.IsCancel = True
+    End Sub
+
+    Private Sub WizardCOA_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardCOA.CloseFromNext
+        ErrorProvider.Clear()
+        If cboMinorityInterest.Text = "" Then
+            ErrorProvider.SetError(cboMinorityInterest, clsError.resourcesError.GetString("NoLevelFourCOA"))
+            WizardCOA.IsValidating = False
+        Else
+            WizardCOA.IsValidating = True
+            WizardStep0.NextTo(WizardMethod) : WizardStep0.IsCancel = True
+        End If
+    End Sub
+
+    Private Sub WizardMethod_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardMethod.CloseFromBack
+        WizardStep0.NextTo(WizardCOA) : WizardStep0.IsCancel = True
+    End Sub
+
+    ''' <summary>
+    ''' A method must be chosen. Measuring at fair value needs the goodwill account and a goodwill
+    ''' on acquisition already processed for this entity and period.
+    ''' </summary>
+    Private Sub WizardMethod_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardMethod.CloseFromNext
+        Try
+            ErrorProvider.Clear()
+            If rbtnShareNA.Checked = False And rbtnMeasuredFairvalue.Checked = False Then
+                ErrorProvider.SetError(rbtnShareNA, clsError.resourcesError.GetString("ChooseProcessType"))
+                WizardMethod.IsValidating = False
+                Exit Sub
+            End If
+            If rbtnMeasuredFairvalue.Checked Then
+                If cboGoodwill.Text = "" Then
+                    ErrorProvider.SetError(cboGoodwill, clsError.resourcesError.GetString("NoLevelFourCOA"))
+                    WizardMethod.IsValidating = False
+                    Exit Sub
+                End If
+                Dim sYearType As String = ""
+                If pclsWComputationMinorityInterest.gf_ValidateMeasuredFairValue(cboEntity, cboPeriod.Text("Fin_Period_Code"), sYearType) = False Then
+                    ErrorProvider.SetError(rbtnMeasuredFairvalue, clsError.resourcesError.GetString("W_AcquisitionGoodWillTB"))
+                    WizardMethod.IsValidating = False
+                    Exit Sub
+                End If
+            End If
+            WizardMethod.IsValidating = True
+            WizardStep0.NextTo(WizardProgress) : WizardStep0.IsCancel = True
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Builds the minority interest journal from the current choices each time the page is
+    ''' reached from Next, then summarises it in the calculation grid.
+    ''' </summary>
+    Private Sub WizardProgress_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardProgress.ShowFromNext
+        Try
+            pclsWProcessOBTB.gf_WizardAcqInitialize(dgResult, cboEntity, Nothing, Nothing, 0, "", "")
+            dgResult.Enabled = False
+            pclsWComputationMinorityInterest.gf_Generate_Journal(dgAcquisitionII, dgResult, cboMinorityInterest, numShareholding, numSharePurchase, numAcqRate, _
+                                                                 txtTotalDebit, txtTotalCredit, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, numPercentage, _
+                                                                 cboGoodwill, rbtnShareNA, rbtnMeasuredFairvalue, cboEntity, cboPeriod, numGoodwill, intExtraMICOACode, numExtraMIForexAmt)
+            dgResult.Enabled = False
+            pclsWComputationMinorityInterest.gf_IntializeForm(dgResult, cboGoodwill, txtInvestment, dgCalculation, txtGoodwill, cboMinorityInterest, rbtnShareNA, rbtnMeasuredFairvalue)
+            dgCalculation.Enabled = False
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WizardProgress_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromBack
+        WizardStep0.NextTo(WizardMethod) : WizardStep0.IsCancel = True
+    End Sub
+
+    ''' <summary>
+    ''' Reverses the earlier support schedule, then saves the result, the acquisition trial balance
+    ''' and the chosen method in one transaction, writes the audit trail and closes.
+    ''' </summary>
+    Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Try
+            If clsData.gf_ValidateAllowProcessForm("GrpRestructuring", clsData.UserGroupId) = False Then
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+
+            GoodWillCode = 0
+            Dim chkBox As New CheckBox
+            chkBox.Checked = False
+
+            clsConnection.gf_BeginTrans()
+            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePrevious_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkBox, Me.Name, False)
+            With pclsWPiecemealAcquisitionGoodwill
+                .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, _
+                                 GoodWillCode, dtpDate, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, _
+                                 0, 0, 0, 0, 0, 0, _
+                                 cboGroup.Text("Fin_Entity_Main_Code"), txtAggregateCode2.Text, False, "", 0)
+                .gf_SaveGoodwill(dgAcquisitionII, "NewAcq", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, GoodWillCode, dtpDate)
+                ' Under fair value the goodwill and the extra minority interest are kept with the method.
+                .gf_SaveGoodwill(CStr(GoodWillCode), 0, rbtnShareNA.Checked, rbtnMeasuredFairvalue.Checked, _
+                                 CStr(IIf(rbtnMeasuredFairvalue.Checked, clsExtended.IsDBNumberNull(cboGoodwill.Text("Fin_COA_Code")), 0)), numGoodwill, _
+                                 CStr(intExtraMICOACode), numExtraMIForexAmt)
+            End With
+            clsConnection.gf_CommitTrans()
+
+            Dim pdatPeriodOfFrom As String = ""
+            Dim pdatPeriodOfTo As String = ""
+            clsExtended.gs_RetrieveFinancialYearNPeriod(cboPeriod.Text("Fin_Period_Code"), pdatPeriodOfFrom, pdatPeriodOfTo)
+            If clsExtended.gf_AuditTrialInsert(Me.Name, "", "", "", txtAggregateCode2.Text, "", "", cboGroup.Text, cboEntity.Text, "", "", pdatPeriodOfFrom, pdatPeriodOfTo, "", "Process Data", False, "") = False Then
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+            Me.Close()
+        Catch ex As Exception
+        End Try
+    End Sub
+
 #End Region
 
 End Class

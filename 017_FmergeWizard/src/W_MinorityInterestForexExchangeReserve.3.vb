@@ -326,6 +326,232 @@ Partial Public Class W_MinorityInterestForexExchangeReserve
         End Try
     End Sub
 
+    Private Sub WizardAcquisitionI_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionI.CloseFromBack
+        Me.WizardStep0.NextTo(Me.WizardShareIssue)
+        Me.WizardStep0.IsCancel = True
+    End Sub
+
+    ''' <summary>
+    ''' Exactly one piecemeal acquisition trial balance must be ticked.
+    ''' </summary>
+    Private Sub WizardAcquisitionI_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionI.CloseFromNext
+        Try
+            Dim intCountSelect As Integer = 0
+            For intRow As Integer = 0 To dgAcquisitionI.RowCount - 1
+                If CBool(dgAcquisitionI.Rows(intRow).Cells("Select").Value) Then intCountSelect += 1
+            Next
+            If intCountSelect <> 1 Then
+                ErrorProvider.SetError(dgAcquisitionI, clsError.resourcesError.GetString("W_AcquisitionGoodWillTB"))
+                Me.WizardAcquisitionI.IsValidating = False
+            Else
+                Me.WizardAcquisitionI.IsValidating = True
+                Me.WizardStep0.NextTo(Me.WizardAcquisitionII)
+                Me.WizardStep0.IsCancel = True
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Loads the trial balance of the ticked row on every forward visit. The first balance sheet
+    ''' row with a rate gives the closing rate and the first equity profit and loss row the
+    ''' average rate.
+    ''' </summary>
+    Private Sub WizardAcquisitionII_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardAcquisitionII.ShowFromNext
+        Try
+            Dim Acq_Date As New DateTimePicker
+            Dim sPreAcqType As String = ""
+            Dim strAcqEntityCode As String = ""
+            numAddClosingRate.Enabled = False
+            numAddAvrRate.Enabled = False
+            dgAcquisitionII.ReadOnly = True
+            For intRow As Integer = 0 To dgAcquisitionI.RowCount - 1
+                If CBool(dgAcquisitionI.Rows(intRow).Cells("Select").Value) Then
+                    Acq_Date.Value = CDate(dgAcquisitionI.Rows(intRow).Cells("Trx_Date").Value)
+                    sPreAcqType = CStr(dgAcquisitionI.Rows(intRow).Cells("PreAcqType").Value)
+                    strAcqEntityCode = CStr(dgAcquisitionI.Rows(intRow).Cells("EntityHistoryCode").Value)
+                    Exit For
+                End If
+            Next
+            pclsWProcessOBTB.gf_WizardAcqInitialize(dgAcquisitionII, cboEntity, Acq_Date, sPreAcqType, clsExtended.IsDBNumberNull(numAddClosingRate.Text), "", strAcqEntityCode)
+            With dgAcquisitionII
+                For intRow As Integer = 0 To .Rows.Count - 1
+                    If .Rows(intRow).Cells("Type").Value = "BS" AndAlso clsExtended.IsDBNumberNull(.Rows(intRow).Cells("Rate").Value) > 0 Then
+                        numAddClosingRate.Text = .Rows(intRow).Cells("Rate").Value
+                        gf_NumBoxFormatNumber(numAddClosingRate, numAddClosingRate.DecimalPoint, True)
+                        Exit For
+                    End If
+                Next
+                For intRow As Integer = 0 To .Rows.Count - 1
+                    If .Rows(intRow).Cells("Type").Value = "PL" AndAlso .Rows(intRow).Cells("COA_LevelOne_Code").Value > 59 AndAlso clsExtended.IsDBNumberNull(.Rows(intRow).Cells("Rate").Value) > 0 Then
+                        numAddAvrRate.Text = .Rows(intRow).Cells("Rate").Value
+                        gf_NumBoxFormatNumber(numAddAvrRate, numAddAvrRate.DecimalPoint, True)
+                        Exit For
+                    End If
+                Next
+                .Columns("Rate").Visible = False
+                .Columns("Debit").Visible = False
+                .Columns("Credit").Visible = False
+            End With
+            Acq_Date.Dispose()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WizardAcquisitionII_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionII.CloseFromBack
+        Me.WizardStep0.NextTo(Me.WizardAcquisitionI)
+        Me.WizardStep0.IsCancel = True
+    End Sub
+
+    Private Sub WizardAcquisitionII_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionII.CloseFromNext
+        Try
+            If dgAcquisitionII.RowCount = 0 Then
+                ErrorProvider.SetError(dgAcquisitionII, clsError.resourcesError.GetString("W_AcquisitionGoodWillTB"))
+                Me.WizardAcquisitionII.IsValidating = False
+            Else
+                Me.WizardAcquisitionII.IsValidating = True
+                Me.WizardStep0.NextTo(Me.WizardTrialBalance)
+                Me.WizardStep0.IsCancel = True
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Reloads the trial balance of the period closed before the selected one on every visit.
+    ''' </summary>
+    Private Sub WizardTrialBalance_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardTrialBalance.ShowFromNext
+        Try
+            numTBClosingRate.Enabled = False
+            numTBAvrRate.Enabled = False
+            pclsWProcessTB.gf_WizardTBInitialize(dgTrialBalance)
+            pclsWProcessTB.gf_WizardTBMinorityInterestForexExchangeReserveInitialize(dgTrialBalance, cboEntity, cboPeriod, numTBClosingRate, numTBAvrRate)
+            dgTrialBalance.Columns("Rate").Visible = False
+            dgTrialBalance.Columns("Debit").Visible = False
+            dgTrialBalance.Columns("Credit").Visible = False
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WizardTrialBalance_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardTrialBalance.CloseFromBack
+        Me.WizardStep0.NextTo(Me.WizardAcquisitionII)
+        Me.WizardStep0.IsCancel = True
+    End Sub
+
+    Private Sub WizardTrialBalance_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardTrialBalance.CloseFromNext
+        Try
+            If dgTrialBalance.RowCount = 0 Then
+                ErrorProvider.SetError(dgTrialBalance, clsError.resourcesError.GetString("VerifyImportTBError"))
+                Me.WizardTrialBalance.IsValidating = False
+            Else
+                Me.WizardTrialBalance.IsValidating = True
+                Me.WizardStep0.NextTo(Me.WizardCOA)
+                Me.WizardStep0.IsCancel = True
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WizardCOA_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardCOA.CloseFromBack
+        Me.WizardStep0.NextTo(Me.WizardTrialBalance)
+        Me.WizardStep0.IsCancel = True
+    End Sub
+
+    ''' <summary>
+    ''' Both the minority interest and the exchange reserve accounts must be chosen.
+    ''' </summary>
+    Private Sub WizardCOA_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardCOA.CloseFromNext
+        If cboMinorityInterest.Text = "" Then
+            ErrorProvider.SetError(cboMinorityInterest, clsError.resourcesError.GetString("NoLevelFourCOA"))
+            Me.WizardCOA.IsValidating = False
+        ElseIf cboExchangeReserve.Text = "" Then
+            ErrorProvider.SetError(cboExchangeReserve, clsError.resourcesError.GetString("NoLevelFourCOA"))
+            Me.WizardCOA.IsValidating = False
+        Else
+            Me.WizardCOA.IsValidating = True
+            Me.WizardStep0.NextTo(Me.WizardProgress)
+            Me.WizardStep0.IsCancel = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Builds the exchange reserve journal from the trial balances, accounts, shares and rates
+    ''' each time the page is reached from Next.
+    ''' </summary>
+    Private Sub WizardProgress_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardProgress.ShowFromNext
+        Try
+            pclsWProcessOBTB.gf_WizardAcqInitialize(dgResult, cboEntity, Nothing, Nothing, 0, "", "")
+            dgResult.Enabled = False
+            pclsWMinorityInterestForexExchangeReserve.gf_Generate_Journal(dgResult, dgTrialBalance, dgAcquisitionII, cboMinorityInterest, cboExchangeReserve, numShareholding, numSharePurchase, _
+                                                                          txtTotalDebit, txtTotalCredit, numPercentage, numAddClosingRate, numAddAvrRate, numTBClosingRate, _
+                                                                          intMICOACode, numMIAmt, numMIRate, numMIForexAmt)
+            dgResult.Enabled = False
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WizardProgress_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromBack
+        Me.WizardStep0.NextTo(Me.WizardCOA)
+        Me.WizardStep0.IsCancel = True
+    End Sub
+
+    ''' <summary>
+    ''' Reverses the earlier journal, saves the result in one transaction, writes the audit trail
+    ''' and hands the result to journal entry.
+    ''' </summary>
+    Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Try
+            ErrorProvider.Clear()
+            WizardProgress.IsValidating = True
+            If clsData.gf_ValidateAllowProcessForm("ImportTBSubGrp", clsData.UserGroupId) = False Then
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+            ' Rows with both totals at zero leave nothing to post.
+            If dgResult.RowCount > 0 Then
+                If clsExtended.IsDBNumberNull(txtTotalDebit.Text) = 0 And clsExtended.IsDBNumberNull(txtTotalCredit.Text) = 0 Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
+            End If
+
+            GoodWillCode = 0
+            ' This wizard has no group option, so an unticked box stands for it.
+            Dim chkIsGroup As New CheckBox
+            chkIsGroup.Checked = False
+            Dim Postpone As String = ""
+            Dim strCurrency As String = ""
+
+            clsConnection.gf_BeginTrans()
+            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkIsGroup, Me.Name, Postpone, False, strCurrency)
+            pclsWPiecemealAcquisitionGoodwill.gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, Nothing, numPercentage, 0, GoodWillCode, dtpDate, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, 0, 0, 0, 0, 0, 0, CInt(cboGroup.Text("Fin_Entity_Main_Code")), txtAggregateCode2.Text, chkIsGroup.Checked, "", 0)
+            clsConnection.gf_CommitTrans()
+
+            If dgResult.RowCount > 0 Then
+                Dim FiscalYear As String = ""
+                Dim FiscalPeriod As String = ""
+                clsExtended.gs_RetrieveFinancialYearNPeriod(cboPeriod.Text("Fin_Period_Code"), FiscalYear, FiscalPeriod)
+                If clsExtended.gf_AuditTrialInsert(Me.Name, "", "", "", txtAggregateCode2.Text, "", "", cboGroup.Text, cboEntity.Text, "", "", FiscalYear, FiscalPeriod, "", "Process Data", False, "") = False Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
+
+                ' The result goes to the journal entry screen, loaded late-bound from the main program.
+                Dim n As New System.Reflection.AssemblyName
+                n.CodeBase = Application.StartupPath & "\ObreRix.exe"
+                Dim t As Type = System.Reflection.Assembly.Load(n).GetType("ObreRix.Trx_JournalEntry", True, True)
+                If Not t Is Nothing Then
+                    Dim obj As Form = DirectCast(Activator.CreateInstance(t), Form)
+                    obj.StartPosition = FormStartPosition.CenterScreen
+                    CallByName(obj, "gf_LoadWizardResult", CallType.Method, _
+                            New Object() {dgResult, cboEntity, cboGroup, dtpDate, txtAggregateCode2.Text, chkIsGroup.Checked, False, False, True, "", Postpone, False, strCurrency})
+                    Me.Close()
+                End If
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
 #End Region
 
 End Class

@@ -366,6 +366,198 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Exactly one piecemeal acquisition trial balance must be ticked.
+    ''' </summary>
+    Private Sub WizardAcquisitionI_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionI.CloseFromNext
+        Try
+            ErrorProvider.Clear()
+            Dim intCountSelect As Integer = 0
+            For intRow As Integer = 0 To dgAcquisitionI.RowCount - 1
+                If CBool(dgAcquisitionI.Rows(intRow).Cells("Select").Value) Then intCountSelect += 1
+            Next
+            If intCountSelect <> 1 Then
+                ErrorProvider.SetError(dgAcquisitionI, resourcesError.GetString("W_AcquisitionGoodWillTB"))
+                WizardAcquisitionI.IsValidating = False
+                Exit Sub
+            End If
+            WizardAcquisitionI.IsValidating = True
+            WizardStep0.NextTo(WizardAcquisitionII)
+            WizardStep0.IsCancel = True
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    '--------------------------------------------------------------------------------------------
+    '   Section :           Acquisition II
+    '-------------------------------------------------------------------------------------------
+    ''' <summary>
+    ''' Loads the trial balance of the ticked row on every forward visit. The first balance sheet
+    ''' row with a rate gives the closing rate and the first equity profit and loss row the average rate.
+    ''' </summary>
+    Private Sub WizardAcquisitionII_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardAcquisitionII.ShowFromNext
+        Try
+            Dim Acq_Date As New DateTimePicker
+            Dim sPreAcqType As String = ""
+            Dim strAcqEntityCode As String = ""
+            numAddClosingRate.Enabled = False
+            numAddAvrRate.Enabled = False
+            dgAcquisitionII.ReadOnly = True
+
+            For intRow As Integer = 0 To dgAcquisitionI.RowCount - 1
+                If CBool(dgAcquisitionI.Rows(intRow).Cells("Select").Value) Then
+                    Acq_Date.Value = CDate(dgAcquisitionI.Rows(intRow).Cells("Trx_Date").Value)
+                    sPreAcqType = CStr(dgAcquisitionI.Rows(intRow).Cells("PreAcqType").Value)
+                    strAcqEntityCode = CStr(dgAcquisitionI.Rows(intRow).Cells("EntityHistoryCode").Value)
+                    Exit For
+                End If
+            Next
+            pclsWProcessOBTB.gf_WizardAcqInitialize(dgAcquisitionII, cboEntity, Acq_Date, sPreAcqType, IsDBNumberNull(numAddClosingRate.Text), "", strAcqEntityCode)
+
+            With dgAcquisitionII
+                For intRow As Integer = 0 To .Rows.Count - 1
+                    If .Rows(intRow).Cells("Type").Value = "BS" AndAlso IsDBNumberNull(.Rows(intRow).Cells("Rate").Value) > 0 Then
+                        numAddClosingRate.Text = .Rows(intRow).Cells("Rate").Value
+                        gf_NumBoxFormatNumber(numAddClosingRate, numAddClosingRate.DecimalPoint, True)
+                        Exit For
+                    End If
+                Next
+                For intRow As Integer = 0 To .Rows.Count - 1
+                    If .Rows(intRow).Cells("Type").Value = "PL" AndAlso .Rows(intRow).Cells("COA_LevelOne_Code").Value > 59 AndAlso IsDBNumberNull(.Rows(intRow).Cells("Rate").Value) > 0 Then
+                        numAddAvrRate.Text = .Rows(intRow).Cells("Rate").Value
+                        gf_NumBoxFormatNumber(numAddAvrRate, numAddAvrRate.DecimalPoint, True)
+                        Exit For
+                    End If
+                Next
+                .Columns("Rate").Visible = False
+                .Columns("Debit").Visible = False
+                .Columns("Credit").Visible = False
+            End With
+            Acq_Date.Dispose()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WizardAcquisitionII_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionII.CloseFromBack
+        ErrorProvider.Clear()
+        WizardStep0.NextTo(WizardAcquisitionI)
+        WizardStep0.IsCancel = True
+    End Sub
+
+    Private Sub WizardAcquisitionII_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionII.CloseFromNext
+        Try
+            ErrorProvider.Clear()
+            If dgAcquisitionII.RowCount = 0 Then
+                ErrorProvider.SetError(dgAcquisitionII, resourcesError.GetString("W_AcquisitionGoodWillTB"))
+                WizardAcquisitionII.IsValidating = False
+                Exit Sub
+            End If
+            WizardAcquisitionII.IsValidating = True
+            WizardStep0.NextTo(WizardCOA)
+            WizardStep0.IsCancel = True
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    '--------------------------------------------------------------------------------------------
+    '   Section :           Chart of accounts
+    '-------------------------------------------------------------------------------------------
+    Private Sub WizardCOA_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardCOA.CloseFromBack
+        ErrorProvider.Clear()
+        WizardStep0.NextTo(WizardAcquisitionII)
+        WizardStep0.IsCancel = True
+    End Sub
+
+    ''' <summary>
+    ''' The goodwill, investment in subsidiary and minority interest accounts are all required.
+    ''' </summary>
+    Private Sub WizardCOA_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardCOA.CloseFromNext
+        Try
+            ErrorProvider.Clear()
+            For Each cboAccount As FMerge_LookUp In New FMerge_LookUp() {cboGoodwill, cboInvSub, cboMI}
+                If cboAccount.Text = "" Then
+                    ErrorProvider.SetError(cboAccount, resourcesError.GetString("NoLevelFourCOA"))
+                    WizardCOA.IsValidating = False
+                    Exit Sub
+                End If
+            Next
+            WizardCOA.IsValidating = True
+            WizardStep0.NextTo(WizardMethod)
+            WizardStep0.IsCancel = True
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    '--------------------------------------------------------------------------------------------
+    '   Section :           Progress
+    '-------------------------------------------------------------------------------------------
+    ''' <summary>
+    ''' Rebuilds the journal from the current choices each time the page is reached from Next, then
+    ''' summarises it in the calculation grid.
+    ''' </summary>
+    Private Sub WizardProgress_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardProgress.ShowFromNext
+        Try
+            pclsWProcessOBTB.gf_WizardAcqInitialize(dgResult, cboEntity, Nothing, Nothing, 0, "", "")
+            dgResult.Enabled = False
+            pclsWPiecemealAcquisitionGoodwill.gf_Generate_Journal(dgAcquisitionII, numInvestmentCost, numNoofshareP, numShareholding, dgResult, cboGoodwill, _
+                                                                  cboInvSub, cboMI, intGoodwillCOACode, numGoodwillAmt, numGoodwillRate, numGoodwillForexAmt, numPercentage, _
+                                                                  numAddClosingRate, rbtnGoodwillConsolidation, rbtnAmountTransferEquity, txtGoodwillEquityMI, chkEnable, _
+                                                                  cboEntity.Text("Fin_Entity_Main_Code"), numOriMIAmt, numAmountTransferEquity)
+            dgResult.Enabled = False
+            pclsWPiecemealAcquisitionGoodwill.gf_IntializeForm(dgResult, cboGoodwill.Text("Fin_COA_Code"), cboInvSub, txtInvestment, dgCalculation, txtGoodwill, _
+                                                               rbtnGoodwillConsolidation, rbtnAmountTransferEquity, numAmountTransferEquity, txtNetAmount, cboMI)
+            dgCalculation.Enabled = False
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub WizardProgress_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromBack
+        ErrorProvider.Clear()
+        WizardStep0.NextTo(WizardMethod)
+        WizardStep0.IsCancel = True
+    End Sub
+
+    ''' <summary>
+    ''' Reverses the earlier support schedule, then saves the result, the piecemeal trial balance
+    ''' and the chosen goodwill option in one transaction, writes the audit trail and closes.
+    ''' </summary>
+    Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Try
+            If gf_ValidateAllowProcessForm("GrpRestructuring", UserGroupId) = False Then
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+
+            GoodWillCode = 0
+            Dim chkBox As New CheckBox
+            chkBox.Checked = False
+
+            clsConnection.gf_BeginTrans()
+            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePrevious_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkBox, Me.Name, False)
+            With pclsWPiecemealAcquisitionGoodwill
+                .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, _
+                                 GoodWillCode, dtpDate, intGoodwillCOACode, numGoodwillAmt, numGoodwillRate, numGoodwillForexAmt, _
+                                 0, 0, 0, 0, 0, 0, _
+                                 cboGroup.Text("Fin_Entity_Main_Code"), txtAggregateCode2.Text, False, "", 0)
+                .gf_SaveGoodwill(dgAcquisitionII, "AddAcq", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, GoodWillCode, dtpDate)
+                .gf_SaveGoodwill(CStr(GoodWillCode), 0, rbtnGoodwillConsolidation.Checked, rbtnAmountTransferEquity.Checked, _
+                                 CStr(IsDBNumberNull(cboGoodwill.Text("Fin_COA_Code"))), numGoodwillAmt, _
+                                 CStr(IsDBNumberNull(cboMI.Text("Fin_COA_Code"))), numAmountTransferEquity, numOriMIAmt, chkEnable.Checked)
+            End With
+            clsConnection.gf_CommitTrans()
+
+            Dim pdatPeriodOfFrom As String = ""
+            Dim pdatPeriodOfTo As String = ""
+            gs_RetrieveFinancialYearNPeriod(cboPeriod.Text("Fin_Period_Code"), pdatPeriodOfFrom, pdatPeriodOfTo)
+            If gf_AuditTrialInsert(Me.Name, "", "", "", txtAggregateCode2.Text, "", "", cboGroup.Text, cboEntity.Text, "", "", pdatPeriodOfFrom, pdatPeriodOfTo, "", "Process Data", False, "") = False Then
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+            Me.Close()
+        Catch ex As Exception
+        End Try
+    End Sub
+
 
 #End Region
 

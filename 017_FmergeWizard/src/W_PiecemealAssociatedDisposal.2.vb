@@ -3,7 +3,7 @@ Imports FMergeBusiness
 Partial Public Class W_PiecemealAssociatedDisposal
     Inherits System.Windows.Forms.Form
 
-    Private Sub W_PiecemealAssociatedDisposal_Load(sender As Object, e As EventArgs)
+    Private Sub W_PiecemealAssociatedDisposal_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Call pclsWPiecemealAssociatedDisposal.gf_IntializeForm(cboGroup, Nothing, cboPeriod, Nothing, lblPeriod)
         Call pclsWPiecemealAssociatedDisposal.gf_IntializeForm(cboEntity, cboGain)
@@ -18,7 +18,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         rbtnAssociates.Checked = True
 
     End Sub
-    Private Sub W_PiecemealAssociatedDisposal_Shown(sender As Object, e As EventArgs)
+    Private Sub W_PiecemealAssociatedDisposal_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 
         Dim sJournal As String = ""
 
@@ -43,7 +43,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         End With
 
     End Sub
-    Private Sub cboEntity_DataCompleteBinding(sender As Object, e As DataGridViewBindingCompleteEventArgs)
+    Private Sub cboEntity_DataCompleteBinding(sender As Object, e As DataGridViewBindingCompleteEventArgs) Handles cboEntity.DataCompleteBinding
 
         With cboEntity.frmLookUpDGV.dgvLookUp
             .Columns("Fin_Entity_Main_Code").Visible = False
@@ -94,7 +94,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         ' Leaving the period box sets the journal date to the end date of that period.
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
     End Sub
-    Private Sub cboEntity_TextChanged(sender As Object, e As EventArgs)
+    Private Sub cboEntity_TextChanged(sender As Object, e As EventArgs) Handles cboEntity.TextChanged
         ' Changing the entity clears the group, so a group picked for an earlier entity is not
         ' kept.
         cboGroup.Text = ""

@@ -52,7 +52,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Me.numInvestmentCost.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(Me.numInvestmentCost.Text), False)
     End Sub
 
-    Private Sub numNoofshareP_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub numNoofshareP_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles numNoofshareP.Validated
         Me.numNoofshareP.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(Me.numNoofshareP.Text), False)
     End Sub
 
@@ -306,12 +306,12 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub WizardJournalDispI_CloseFromBack(ByVal sender As Object, ByVal e As UI.Wizard.PageEventArgs)
+    Private Sub WizardJournalDispI_CloseFromBack(ByVal sender As Object, ByVal e As UI.Wizard.PageEventArgs) Handles WizardJournalDispI.CloseFromBack
         ErrorProvider.Clear()
         WizardStep0.NextTo(WizardAcquisitionII)
         WizardStep0.IsCancel = True
     End Sub
-    Private Sub WizardJournalDispI_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub WizardJournalDispI_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardJournalDispI.ShowFromNext
         Try
             If dgJournalI.Rows.Count > 0 Then Exit Sub
             Call pclsJournal.gf_WizardJrIniMultiFilter(Me.dgJournalI, Me.cboPeriod, Me.cboEntity, Me.txtAggregateCode2.Text, Me.txtAggregateCode3.Text)
@@ -319,7 +319,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
         End Try
     End Sub
 
-    Private Sub WizardJournalDispI_CloseFromNext(ByVal sender As Object, ByVal e As UI.Wizard.PageEventArgs)
+    Private Sub WizardJournalDispI_CloseFromNext(ByVal sender As Object, ByVal e As UI.Wizard.PageEventArgs) Handles WizardJournalDispI.CloseFromNext
         Try
             ErrorProvider.Clear()
             WizardJournalDispI.IsValidating = True
@@ -328,19 +328,19 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub WizardJournalDispII_CloseFromBack(ByVal sender As Object, ByVal e As UI.Wizard.PageEventArgs)
+    Private Sub WizardJournalDispII_CloseFromBack(ByVal sender As Object, ByVal e As UI.Wizard.PageEventArgs) Handles WizardJournalDispII.CloseFromBack
         ErrorProvider.Clear()
         WizardStep0.NextTo(WizardJournalDispI)
         WizardStep0.IsCancel = True
     End Sub
-    Private Sub WizardJournalDispII_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub WizardJournalDispII_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardJournalDispII.ShowFromNext
         Try
             Call pclsWPiecemealAssociatedDisposal.gf_Journal(Me.dgJournalI, Me.dgJournalII)
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Sub WizardJournalDispII_CloseFromNext(ByVal sender As Object, ByVal e As UI.Wizard.PageEventArgs)
+    Private Sub WizardJournalDispII_CloseFromNext(ByVal sender As Object, ByVal e As UI.Wizard.PageEventArgs) Handles WizardJournalDispII.CloseFromNext
         Try
             ErrorProvider.Clear()
             WizardJournalDispII.IsValidating = True
@@ -349,13 +349,13 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub WizardCOA_CloseFromBack(ByVal sender As Object, ByVal e As UI.Wizard.PageEventArgs)
+    Private Sub WizardCOA_CloseFromBack(ByVal sender As Object, ByVal e As UI.Wizard.PageEventArgs) Handles WizardCOA.CloseFromBack
         ErrorProvider.Clear()
         WizardStep0.NextTo(WizardJournalDispII)
         WizardStep0.IsCancel = True
     End Sub
 
-    Private Sub WizardCOA_CloseFromNext(ByVal sender As Object, ByVal e As UI.Wizard.PageEventArgs)
+    Private Sub WizardCOA_CloseFromNext(ByVal sender As Object, ByVal e As UI.Wizard.PageEventArgs) Handles WizardCOA.CloseFromNext
         Try
             ErrorProvider.Clear()
             WizardCOA.IsValidating = True

@@ -65,13 +65,13 @@ Partial Public Class W_PiecemealAssociatedDisposal
 
         End Try
     End Sub
-    Private Sub WizardProgress_CloseFromBack(ByVal sender As System.Object, ByVal e As PageEventArgs)
+    Private Sub WizardProgress_CloseFromBack(ByVal sender As System.Object, ByVal e As PageEventArgs) Handles WizardProgress.CloseFromBack
         ' Clears marks from an earlier pass so they do not show again on the OCI page.
         ErrorProvider.Clear()
         WizardStep0.NextTo(WizardOCI)
         WizardStep0.IsCancel = True
     End Sub
-    Private Sub WizardProgress_ShowFromNext(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub WizardProgress_ShowFromNext(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WizardProgress.ShowFromNext
         Try
             ' The result grid is set up before the journal is generated, since gf_Generate_Journal
             ' receives it.
@@ -113,5 +113,60 @@ Partial Public Class W_PiecemealAssociatedDisposal
         Catch ex As Exception
 
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The OCI report buttons need report-only rights on GoodwillGrp and a chosen account, and
+    ''' show the journal listing of that account.
+    ''' </summary>
+    Private Sub btnWriteOff_Click(ByVal sender As Object) Handles btnWriteOff.Click
+        ErrorProvider.Clear()
+        If pclsWPiecemealAcquisitionGoodwill.gf_ValidateReportOnlyUserSecurities("GoodwillGrp") = False Then Exit Sub
+        If cboGoodwill.Text.Trim = "" Then
+            ErrorProvider.SetError(cboGoodwill, clsError.resourcesError.GetString("NoLevelFourCOA"))
+            Exit Sub
+        End If
+        pclsWDisposalGainLoss.gf_ProcessReport(ErrorProvider, New MelbeTor.Rpt_Container, cboGroup, cboEntity, cboPeriod, cboGoodwill, 0)
+    End Sub
+
+    Private Sub btnReserve_Click(ByVal sender As Object) Handles btnReserve.Click
+        ErrorProvider.Clear()
+        If pclsWPiecemealAcquisitionGoodwill.gf_ValidateReportOnlyUserSecurities("GoodwillGrp") = False Then Exit Sub
+        If cboReserve.Text.Trim = "" Then
+            ErrorProvider.SetError(cboReserve, clsError.resourcesError.GetString("NoLevelFourCOA"))
+            Exit Sub
+        End If
+        pclsWDisposalGainLoss.gf_ProcessReport(ErrorProvider, New MelbeTor.Rpt_Container, cboGroup, cboEntity, cboPeriod, cboReserve, 0)
+    End Sub
+
+    Private Sub btnOtherGoodwill_Click(ByVal sender As Object) Handles btnOtherGoodwill.Click
+        ErrorProvider.Clear()
+        If pclsWPiecemealAcquisitionGoodwill.gf_ValidateReportOnlyUserSecurities("GoodwillGrp") = False Then Exit Sub
+        If cboOtherGoodwill.Text.Trim = "" Then
+            ErrorProvider.SetError(cboOtherGoodwill, clsError.resourcesError.GetString("NoLevelFourCOA"))
+            Exit Sub
+        End If
+        pclsWDisposalGainLoss.gf_ProcessReport(ErrorProvider, New MelbeTor.Rpt_Container, cboGroup, cboEntity, cboPeriod, cboOtherGoodwill, 0)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the listing of the journals ticked on the acquisition page (one) or the disposal
+    ''' journal page (two).
+    ''' </summary>
+    Private Sub btnWorkingOne_Click(ByVal sender As Object) Handles btnWorkingOne.Click
+        pf_ShowJournalWorking(dgAcquisitionI)
+    End Sub
+
+    Private Sub btnWorkingTwo_Click(ByVal sender As Object) Handles btnWorkingTwo.Click
+        pf_ShowJournalWorking(dgJournalI)
+    End Sub
+
+    Private Sub pf_ShowJournalWorking(ByRef dgJournal As FMerge_DataGridViewEntry)
+        If clsData.gf_ValidateViewOnlyForm("GoodwillGrp", clsData.UserGroupId) = True Then
+            With pclsWReversalJournalEntryRatio
+                If .gf_ValidateRecords(dgJournal, ErrorProvider) = False Then Exit Sub
+                .gf_ProcessReport(ErrorProvider, New MelbeTor.Rpt_Container, dgJournal, cboEntity)
+            End With
+        End If
     End Sub
 End Class

@@ -90,24 +90,23 @@ Partial Public Class W_PiecemealAssociatedDisposal
 #Region "Variable Declaration"
 
     ''' <summary>
-    ''' These business-object fields are not initialised here, so each one is Nothing until the form
-    ''' assigns it. Any member called before that assignment raises a NullReferenceException.
+    ''' Each form instance creates its own business objects when it is built.
     ''' </summary>
-    Private pclsWPiecemealAssociatedDisposal As FMergeBusiness.clsWPiecemealAssociatedDisposal
-    Private pclsWDisposalGainLoss As FMergeBusiness.clsWDisposalGainLoss
-    Private pclsWPiecemealAcquisitionGoodwill As FMergeBusiness.clsWPiecemealAcquisitionGoodwill
-    Private pclsWProcessOBTB As FMergeBusiness.clsWProcessOBTB
-    Private pclsJournal As FMergeBusiness.clsJournalEntry
-    Private pclsPeriod As FMergeBusiness.clsPeriod
-    Private pclsTrxEntity As FMergeBusiness.clsTrxEntity
-    Private pclsWProcessAssociate As FMergeBusiness.clsWProcessAssociate
-    Private pclsDRAVEVIOForeignExchangeReserve As FMergeBusiness.clsDRAVEVIOForeignExchangeReserve
+    Private pclsWPiecemealAssociatedDisposal As New FMergeBusiness.clsWPiecemealAssociatedDisposal
+    Private pclsWDisposalGainLoss As New FMergeBusiness.clsWDisposalGainLoss
+    Private pclsWPiecemealAcquisitionGoodwill As New FMergeBusiness.clsWPiecemealAcquisitionGoodwill
+    Private pclsWProcessOBTB As New FMergeBusiness.clsWProcessOBTB
+    Private pclsJournal As New FMergeBusiness.clsJournalEntry
+    Private pclsPeriod As New FMergeBusiness.clsPeriod
+    Private pclsTrxEntity As New FMergeBusiness.clsTrxEntity
+    Private pclsWProcessAssociate As New FMergeBusiness.clsWProcessAssociate
+    Private pclsDRAVEVIOForeignExchangeReserve As New FMergeBusiness.clsDRAVEVIOForeignExchangeReserve
     ''' <summary>
     ''' This is the only business object taken from ValsaNo instead of FMergeBusiness, so
     ''' the form depends on both assemblies.
     ''' </summary>
-    Private pclsWOCIMinorityShareofProfit As ValsaNo.clsW_OCIMinorityShareofProfit
-    Private pclsWReversalJournalEntryRatio As FMergeBusiness.clsWReversalJournalEntryRatio
+    Private pclsWOCIMinorityShareofProfit As New ValsaNo.clsW_OCIMinorityShareofProfit
+    Private pclsWReversalJournalEntryRatio As New FMergeBusiness.clsWReversalJournalEntryRatio
 
     ''' <summary>
     ''' Both codes are Integer fields with no initialiser, so each reads as 0 until it is assigned.

@@ -396,5 +396,56 @@ Partial Public Class W_PiecemealMinorityInterestDisposal
 
     End Sub
 
+    ''' <summary>
+    ''' Reverses the earlier journal, saves the result and the disposal trial balance in one
+    ''' transaction, writes the audit trail and hands the result to journal entry.
+    ''' </summary>
+    Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Try
+            If clsData.gf_ValidateAllowProcessForm("GrpRestructuring", clsData.UserGroupId) = False Then
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+
+            iGoodWillCode = 0
+            Dim ErrorMesg As String = ""
+            Dim gsEvent As String = ""
+            Dim chkReversal As New CheckBox
+            chkReversal.Checked = False
+
+            clsConnection.gf_BeginTrans()
+            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkReversal, Me.Name, ErrorMesg, False, gsEvent)
+            With pclsWPiecemealAcquisitionGoodwill
+                .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, iGoodWillCode, dtpDate, _
+                                 intMICOACode, numMIAmt, numMIRate, numMIForexAmt, 0, 0, 0, 0, 0, 0, _
+                                 cboGroup.Text("Fin_Entity_Main_Code"), txtAggregateCode2.Text, False, "", 0)
+                .gf_SaveGoodwill(dgAcquisitionII, "AddDisposal", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, iGoodWillCode, dtpDate)
+            End With
+            clsConnection.gf_CommitTrans()
+
+            If dgResult.RowCount > 0 Then
+                Dim iYear As String = ""
+                Dim iMonth As String = ""
+                clsExtended.gs_RetrieveFinancialYearNPeriod(cboPeriod.Text("Fin_Period_Code"), iYear, iMonth)
+                If clsExtended.gf_AuditTrialInsert(Me.Name, "", "", "", txtAggregateCode2.Text, "", "", cboGroup.Text, cboEntity.Text, "", "", iYear, iMonth, "", "Process Data", False, "") = False Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
+
+                Dim assemName As New System.Reflection.AssemblyName()
+                assemName.CodeBase = Application.StartupPath & "\ObreRix.exe"
+                Dim tType As System.Type = System.Reflection.Assembly.Load(assemName).GetType("ObreRix.Trx_JournalEntry", True, True)
+                If Not tType Is Nothing Then
+                    Dim fForm As Form = CType(Activator.CreateInstance(tType), Form)
+                    fForm.StartPosition = FormStartPosition.CenterScreen
+                    CallByName(fForm, "gf_LoadWizardResult", CallType.Method, dgResult, cboEntity, cboGroup, dtpDate, txtAggregateCode2.Text, _
+                               False, False, False, True, "", ErrorMesg, False, gsEvent)
+                    Me.Close()
+                End If
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
 #End Region
 End Class

@@ -491,6 +491,72 @@ Partial Public Class W_PiecemealOtherInvestmentDisposal
         WizardStep0.IsCancel = True
     End Sub
 
+    ''' <summary>
+    ''' Builds the disposal journal from the acquisition and disposal journals and fills the gain
+    ''' or loss summary. The delete path has no journal to build.
+    ''' </summary>
+    Private Sub WizardProgress_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardProgress.ShowFromNext
+        Try
+            If rbtnProcess.Checked = False Then Exit Sub
+            pclsWProcessOBTB.gf_WizardAcqInitialize(dgResult, cboEntity, Nothing, Nothing, 0, "", "")
+            dgResult.Enabled = False
+            pclsWPiecemealOtherInvestmentDisposal.gf_Generate_Journal(dgAcquisitionII, dgJournalII, numNoofshareP, numShareDisp, numCostDisp, dgResult, cboGain, numDisposalProceed, numPercentage, numGainLossDisposal)
+            pclsWPiecemealOtherInvestmentDisposal.gf_IntializeForm(numDisposalProceed, txtDisposalProceed, txtCostofInvestment, numCostDisp, txtDisposalCompany, dgResult, txtAcquisition, txtDisposalGroup, numGainLossDisposal)
+            dgResult.Enabled = False
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Reverses the earlier journal and saves the result with the proceeds and the gain or loss in
+    ''' one transaction, then writes the audit trail and hands the result to journal entry.
+    ''' </summary>
+    Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Try
+            ErrorProvider.Clear()
+            If clsData.gf_ValidateAllowProcessForm("GrpRestructuring", clsData.UserGroupId) = False Then
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+
+            GoodWillCode = 0
+            Dim ErrorMesg As String = ""
+            Dim gsEvent As String = ""
+            Dim chkReversal As New CheckBox
+            chkReversal.Checked = False
+
+            clsConnection.gf_BeginTrans()
+            Dim pclsDRAVEVIOForeignExchangeReserve As New clsDRAVEVIOForeignExchangeReserve
+            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkReversal, Me.Name, ErrorMesg, False, gsEvent)
+            pclsWPiecemealAcquisitionGoodwill.gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numCostDisp, numPercentage, 0, GoodWillCode, dtpDate, _
+                                                              0, 0, 0, 0, IsDBNumberNull(numDisposalProceed.Text), 0, 0, 0, numGainLossDisposal, 0, _
+                                                              0, txtAggregateCode2.Text, False, "", 0)
+            clsConnection.gf_CommitTrans()
+
+            If dgResult.RowCount > 0 Then
+                Dim iYear As String = ""
+                Dim iMonth As String = ""
+                clsExtended.gs_RetrieveFinancialYearNPeriod(cboPeriod.Text("Fin_Period_Code"), iYear, iMonth)
+                If clsExtended.gf_AuditTrialInsert(Me.Name, "", "", "", txtAggregateCode2.Text, "", "", cboGroup.Text, cboEntity.Text, "", "", iYear, iMonth, "", "Process Data", False, "") = False Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
+
+                Dim assemName As New System.Reflection.AssemblyName()
+                assemName.CodeBase = Application.StartupPath & "\ObreRix.exe"
+                Dim tType As System.Type = System.Reflection.Assembly.Load(assemName).GetType("ObreRix.Trx_JournalEntry", True, True)
+                If Not tType Is Nothing Then
+                    Dim fForm As Form = CType(Activator.CreateInstance(tType), Form)
+                    fForm.StartPosition = FormStartPosition.CenterScreen
+                    CallByName(fForm, "gf_LoadWizardResult", CallType.Method, dgResult, cboEntity, cboGroup, dtpDate, txtAggregateCode2.Text, _
+                               False, False, False, True, "", ErrorMesg, False, gsEvent)
+                    Me.Close()
+                End If
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
 
 #End Region
 

@@ -1,0 +1,23 @@
+Imports System.Reflection
+
+''' <summary>
+''' The cash-flow working wizard keeps its selection page open, and says why, until a period is
+''' chosen.
+''' </summary>
+Public Class CashFlowWorkingWizardTests
+
+    <Fact>
+    Public Sub SelectionPageStaysOpenUntilAPeriodIsChosen()
+        Using frm As New ValsaNo.W_CashFlow_Working
+            Dim wiz As DrateTix.UI.Wizard.Wizard = frm.Controls.Find("WizardStep0", True)(0)
+            Dim pgSubsi As DrateTix.UI.Wizard.WizardPage = frm.Controls.Find("WizardSubsi", True)(0)
+            Dim ep As ErrorProvider = frm.GetType().GetProperty("ErrorProvider", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)
+
+            wiz.NextTo(pgSubsi)
+            Assert.False(wiz.Next())
+            Assert.Same(pgSubsi, wiz.Page)
+            Assert.Equal("Period cannot be blank.", ep.GetError(frm.Controls.Find("cboPeriod", True)(0)))
+        End Using
+    End Sub
+
+End Class
