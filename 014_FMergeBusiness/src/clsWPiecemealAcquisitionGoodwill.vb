@@ -436,7 +436,7 @@ Public Class clsWPiecemealAcquisitionGoodwill
                                     ByRef cboPeriod As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
                                     ByRef FormName As String, ByRef numInvestmentCost As FMerge_NumberBox, _
                                     ByRef numPercentage As Double, ByRef numAdditionalPercentage As Double, _
-                                    ByRef GoodWillCode As Integer, ByRef dtpDate As FMerge_DatePicker, _
+                                    ByRef GoodWillCode As Integer, Optional ByRef dtpDate As FMerge_DatePicker = Nothing, _
                                     Optional ByRef intGoodwillCOACode As Integer = 0, _
                                     Optional ByRef numGoodwillAmt As Double = 0, Optional ByRef numGoodwillRate As Double = 0, _
                                     Optional ByRef numGoodwillForexAmt As Double = 0, Optional ByRef numDisposalProceed As Double = 0, _
@@ -566,7 +566,8 @@ Public Class clsWPiecemealAcquisitionGoodwill
                     For intIndex = 0 To .Rows.Count - 1
                         strSaveType = "Finproc_Trx_Goodwill_Detail_Insert"
                         prmFin_GoodwillCode.Value = GoodWillCode
-                        prmFin_GoodwillGroup.Value = dtpDate.Value
+                        ' Without a date the period's end date is saved, as the wizards set dtpDate from it.
+                        prmFin_GoodwillGroup.Value = If(dtpDate Is Nothing, New clsPeriod().gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate"), dtpDate.Value)
                         prmFin_GoodwillGroupType.Value = sSaveType
                         ' The account key comes from the cell's Tag, not its displayed value.
                         prmFin_COA_Code.Value = .Rows(intIndex).Cells("Fin_COA_Code").Tag

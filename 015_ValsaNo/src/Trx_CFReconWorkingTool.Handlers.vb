@@ -2,7 +2,8 @@ Imports System.Reflection
 
 ''' <summary>
 ''' The part of the reconciliation working tool that its other files leave out: construction, Load,
-''' the selection lookups, Retrieve All, the grid's Detail button and the buttons of the movement and
+''' the toolbar and summary (new, open, save, delete, close, generate code and description), the
+''' selection lookups, Retrieve All, the grid's Detail button and the buttons of the movement and
 ''' statement tabs, which open the sub-category movement, activity and account reports.
 ''' </summary>
 Partial Public Class Trx_CFReconWorkingTool
@@ -27,6 +28,136 @@ Partial Public Class Trx_CFReconWorkingTool
         End With
         bIsLoadForm = False
     End Sub
+
+#Region "Toolbar and summary"
+    ''' <summary>
+    ''' The key of the working on the details tab; empty for a new one, which Save inserts.
+    ''' </summary>
+    Private sFinCode As String = ""
+    ''' <summary>
+    ''' 1 while a stored working is loaded, so Delete asks before removing it; 0 after every reset.
+    ''' </summary>
+    Private iDeleteDirty As Integer
+
+    Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
+        ClearForm()
+        tabInfomation.SelectTab("tabpDetails")
+        txtCode.Focus()
+    End Sub
+
+    Private Sub dgvSummary_DoubleClick() Handles dgvSummary.DGV_Ext_CellDoubleClick
+        If dgvSummary.dgvData.RowCount <= 0 Then Exit Sub
+        sFinCode = dgvSummary.dgvData.CurrentRow.Cells("Fin_CF_ReconWorking_Code").Value
+        bIsLoadForm = True
+        RetrieveFormData()
+        bIsLoadForm = False
+        tabInfomation.SelectTab("tabpDetails")
+        txtCode.Focus()
+        iDeleteDirty = 1
+    End Sub
+
+    ''' <summary>
+    ''' The stored figures belong to the stored selection, so once they are loaded the working may be
+    ''' saved again without another Retrieve All (the lookups' TextChanged cleared the flag).
+    ''' </summary>
+    Private Sub RetrieveFormData()
+        With pclsTrxCFReconWorkingTool
+            If .gf_RetrieveRecord(sFinCode, cboOptionType, txtCode, txtDesc, cboPeriod, cboGroup, cboEntity, chkIntercoCF1, chkIntercoCF2, chkIntercoCF3, chkIntercoCF4, chkIntercoCF5, chkIntercoCF6, chkIntercoCF7, chkIntercoCF8, chkIntercoCF9, chkExcludeAll, cboSortBy, chkHideWODiscrepancy, lDSCFReconWork, cboSubCategory, txtReconWorkingTotal, txtSOCFProfit, txtSOCFNoncash, txtSOCFOperating, txtSOCFWorkingCapital, txtSOCFCFOperatingActivity, txtSOCFExternalCFOperatingActivity, txtSOCFCFInvestingActivity, txtSOCFExternalCFInvestingActivity, txtSOCFCFFinancingActivity, txtSOCFExternalCFFinancingActivity, txtSOCFNetIncreaseDescrese, txtSOCFEffect, txtSOCFBalBF, txtSOCFEnd, txtSOCFBalCF, txtSOCFVar) = True Then
+                blnClickRetrieve = True
+                .gf_Initializeform(dgvReconWorking)
+                .gf_InitializeDGV(lDSCFReconWork, dgvReconWorking, cboSortBy, chkHideWODiscrepancy)
+                If cboSubCategory.Text.Trim <> "" Then
+                    pf_FillMovement()
+                End If
+            End If
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Empties the details tab and its working data and reloads the summary, so a saved or deleted
+    ''' working shows there at once.
+    ''' </summary>
+    Private Sub ClearForm()
+        bIsLoadForm = True
+        With pclsTrxCFReconWorkingTool
+            .gf_ClearForm(Me)
+            .gf_IntializeForm(dgvSummary, cboGroup, cboEntity, cboOptionType, cboSortBy, cboSubCategory)
+            .gf_Initializeform(dgvReconWorking)
+        End With
+        sFinCode = ""
+        iDeleteDirty = 0
+        lDSCFReconWork = New DataSet
+        blnClickRetrieve = False
+        ErrorProvider.Clear()
+        bIsLoadForm = False
+    End Sub
+
+    Private Function pf_SaveRecord() As Boolean
+        With pclsTrxCFReconWorkingTool
+            If .gf_ValidateUserSecurities(True) = False Then Return False
+            If .gf_Validate(ErrorProvider, sFinCode, txtCode, txtDesc, cboOptionType, cboGroup, cboEntity, cboPeriod, tabCFReconWorking, blnClickRetrieve, btnRetrieveAll) = False Then Return False
+            Return .gf_SaveRecord(sFinCode, cboOptionType, txtCode, txtDesc, cboPeriod, cboGroup, cboEntity, chkIntercoCF1, chkIntercoCF2, chkIntercoCF3, chkIntercoCF4, chkIntercoCF5, chkIntercoCF6, chkIntercoCF7, chkIntercoCF8, chkIntercoCF9, cboSortBy, chkHideWODiscrepancy, lDSCFReconWork, Me.Name)
+        End With
+    End Function
+
+    Private Sub tlbBsForm_ToolBarbtnSaveNNew_Click() Handles tlbBsForm.ToolBarbtnSaveNNew_Click
+        If pf_SaveRecord() = True Then
+            ClearForm()
+            tabInfomation.SelectTab("tabpDetails")
+            txtCode.Focus()
+        End If
+    End Sub
+
+    Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
+        If pf_SaveRecord() = True Then
+            Me.Close()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Security, confirmation and the period lock of the stored working must all pass, in that
+    ''' order, before gf_DeleteRecord removes it.
+    ''' </summary>
+    Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click
+        With pclsTrxCFReconWorkingTool
+            If .gf_ValidateUserSecurities(False) = True Then
+                If clsData.gf_DeleteTrans(iDeleteDirty) = DialogResult.Yes Then
+                    If .gf_ValidateRecord(ErrorProvider, sFinCode, True, cboPeriod) = True Then
+                        If .gf_DeleteRecord(sFinCode, True, Me.Name) = True Then
+                            ClearForm()
+                            tabInfomation.SelectTab("tabpDetails")
+                            txtCode.Focus()
+                        End If
+                    End If
+                End If
+            End If
+        End With
+    End Sub
+
+    Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' The code and description are made from the chosen data type, period and group or entity, so
+    ''' those must be chosen first; a box already holding text is overwritten only if the user agrees.
+    ''' </summary>
+    Private Sub btnGenerateCode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGenerateCode.Click
+        pf_Generate(True, txtCode)
+    End Sub
+
+    Private Sub btnGenerateDesc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGenerateDesc.Click
+        pf_Generate(False, txtDesc)
+    End Sub
+
+    Private Sub pf_Generate(ByVal bIsFromCode As Boolean, ByVal txtSender As FMerge_TextBox)
+        With pclsTrxCFReconWorkingTool
+            If .gf_Validate(ErrorProvider, cboOptionType, cboGroup, cboEntity, cboPeriod, tabCFReconWorking) = False Then Exit Sub
+            If .gf_Validate(txtSender, bIsFromCode) = False Then Exit Sub
+            .gf_Generate(cboPeriod, cboGroup, cboEntity, cboOptionType, bIsFromCode, txtSender)
+        End With
+    End Sub
+#End Region
 
 #Region "Selection"
     ''' <summary>

@@ -7,7 +7,7 @@ Partial Public Class Trx_Edit_COAMapping
     Inherits bsForm
 
 
-    Private Sub tlbBsForm_ToolBarbtnSaveNNew_Click()
+    Private Sub tlbBsForm_ToolBarbtnSaveNNew_Click() Handles tlbBsForm.ToolBarbtnSaveNNew_Click
         Try
             With pclsTrxEditCOAMapping
                 If .gf_ValidateUserSecurities Then
@@ -62,7 +62,7 @@ Partial Public Class Trx_Edit_COAMapping
 
     End Sub
 
-    Private Sub tlbBsForm_ToolBarbtnClose_Click()
+    Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         'To resolve bug where the grid skip to the last row 
         'after clicking on X in top right corner
         iClickTime = 1
@@ -81,7 +81,7 @@ Partial Public Class Trx_Edit_COAMapping
     End Sub
 
 
-    Private Sub tlbBsForm_ToolBarbtnUp_Click()
+    Private Sub tlbBsForm_ToolBarbtnUp_Click() Handles tlbBsForm.ToolBarbtnUp_Click
 
         Dim blnSaved As Boolean
 
@@ -139,7 +139,7 @@ Partial Public Class Trx_Edit_COAMapping
 
     End Sub
 
-    Private Sub tlbBsForm_ToolBarbtnDown_Click()
+    Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click
 
         Dim blnSaved As Boolean
 
@@ -244,7 +244,7 @@ Partial Public Class Trx_Edit_COAMapping
 
     End Sub
 
-    Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
 
         ' Index 0 is the Summary tab, so selecting it discards the details by reloading a blank
         ' form.
@@ -279,7 +279,7 @@ Partial Public Class Trx_Edit_COAMapping
 
     End Sub
 
-    Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
 
         With Me
             'Reason for Leaving Tab

@@ -13,7 +13,7 @@ Partial Public Class Trx_Edit_COAMapping
     '                   Control Event
     '-----------------------------------------------------------------------
 
-    Private Sub chkL3HideTB_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub chkL3HideTB_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkL3HideTB.CheckedChanged
         ' Skipped while loading or saving, so changes made by code to the check box do not rebuild
         ' the detail grid.
         If bIsLoadForm = False Then
@@ -38,7 +38,7 @@ Partial Public Class Trx_Edit_COAMapping
         End If
     End Sub
 
-    Private Sub chkL4HideTB_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub chkL4HideTB_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkL4HideTB.CheckedChanged
         If bIsLoadForm = False Then
             ErrorProvider.Clear()
             If blnL4DGVSelectCell = True Then
@@ -87,7 +87,7 @@ Partial Public Class Trx_Edit_COAMapping
         End Try
     End Sub
 
-    Private Sub btnMapAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnMapAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnMapAdd.Click
         If bIsLoadForm = False Then
             With pclsTrxEditCOAMapping
                 ' Security is checked before any validation or UI change.

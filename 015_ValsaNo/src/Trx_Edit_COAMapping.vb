@@ -135,7 +135,7 @@ Partial Public Class Trx_Edit_COAMapping
     ''' <summary>
     ''' Opens the level 4 account whose code is in the clicked row's COA_Code Tag.
     ''' </summary>
-    Private Sub dgvL3L4_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvL3L4_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvL3L4.CellClick
         Dim sFinCode As String
 
         With dgvL3L4
@@ -301,7 +301,7 @@ Partial Public Class Trx_Edit_COAMapping
         End With
     End Sub
 
-    Private Sub dgvSummary_labelAdd()
+    Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
         With pclsTrxEditCOAMapping
             ' bIsLoadForm is True only while the form is filled by code; it is set back to False
             ' right after.
@@ -316,7 +316,7 @@ Partial Public Class Trx_Edit_COAMapping
         tabInfomation.SelectTab("tabpDetails")
     End Sub
 
-    Private Sub dgvSummary_DoubleClick()
+    Private Sub dgvSummary_DoubleClick() Handles dgvSummary.DGV_Ext_CellDoubleClick
         If dgvSummary.dgvData.RowCount > FMergeBusiness.clsData.gc_iZero Then
             iCurRow = dgvSummary.dgvData.CurrentRow.Index
             ' sFinCode identifies the loaded mapping; the delete and save calls use it.
@@ -397,7 +397,7 @@ Partial Public Class Trx_Edit_COAMapping
         tabEditCOA.SelectTab("TabCompareTB")
     End Sub
 
-    Private Sub tlbBsForm_ToolBarbtnDelete_Click()
+    Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click
         With pclsTrxEditCOAMapping
             If .gf_ValidateUserSecurities(False) Then
                 ' Steps run in a fixed order: security check, user confirmation, record
@@ -423,7 +423,7 @@ Partial Public Class Trx_Edit_COAMapping
         End With
     End Sub
 
-    Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click()
+    Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
         With pclsTrxEditCOAMapping
             If .gf_ValidateUserSecurities(True) Then
                 If .gf_Validate(ErrorProvider, sFinCode, txtCode, txtDescription, cboEntity, cboPeriod, cboTBType, tabEditCOA, cboMappingSort) Then

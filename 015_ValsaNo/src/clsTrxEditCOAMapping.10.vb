@@ -407,10 +407,10 @@ Partial Public Class clsTrxEditCOAMapping
     End Function
 
     ''' <summary>
-    ''' True checks save permission and False checks delete permission, both for the "COAMapping"
+    ''' True (the default) checks save permission and False delete permission, both for the "COAMapping"
     ''' form. An exception is reported without stopping and returns False.
     ''' </summary>
-    Public Function gf_ValidateUserSecurities(ByRef blnIsSave As Boolean) As Boolean
+    Public Function gf_ValidateUserSecurities(Optional ByRef blnIsSave As Boolean = True) As Boolean
         Try
             gf_ValidateUserSecurities = True
 

@@ -46,4 +46,17 @@ Public Class CFReconWorkingToolTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub GenerateCodeAsksForTheDataTypeBeforeMakingACode()
+        Using frm As New ValsaNo.Trx_CFReconWorkingTool
+            Dim btnGenerateCode As Button = frm.Controls.Find("btnGenerateCode", True)(0)
+            Dim cboOptionType As Control = frm.Controls.Find("cboOptionType", True)(0)
+            GetType(Button).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(btnGenerateCode, New Object() {EventArgs.Empty})
+
+            Dim ep As ErrorProvider = frm.GetType().GetField("ErrorProvider", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)
+            Assert.Equal("Please define the data.", ep.GetError(cboOptionType))
+            Assert.Equal("", frm.Controls.Find("txtCode", True)(0).Text)
+        End Using
+    End Sub
+
 End Class

@@ -1,0 +1,38 @@
+Imports System.Reflection
+
+''' <summary>
+''' The COA mapping editor carries an edited level 4 system / manual amount up to its level 3
+''' account.
+''' </summary>
+Public Class EditCOAMappingTests
+
+    <Fact>
+    Public Sub SameAsDraftSetsTheManualAmountAndRollsItUpToLevel3()
+        Using frm As New ValsaNo.Trx_Edit_COAMapping
+            Dim dgvLevel4 As DrateTix.FMerge_DataGridViewEntry = frm.Controls.Find("dgvLevel4", True)(0)
+            Dim dgvLevel3 As DrateTix.FMerge_DataGridViewEntry = frm.Controls.Find("dgvLevel3", True)(0)
+            Dim dtbl As Func(Of String, DataTable) = Function(s) CType(frm.GetType().GetField(s, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm), DataTable)
+            Dim dtblL4 As DataTable = dtbl("dtblL4")
+            Dim dtblL3 As DataTable = dtbl("dtblL3")
+
+            ' Account 401 has a manual amount of 60 against a draft of 100; 402 keeps its system amount.
+            dtbl("dtblL2").Rows.Add("2", "L2", "Level two", "150", "110", "40")
+            dtblL3.Rows.Add("3", "2", "L3", "Level three", "150", "110", "40")
+            dtblL4.Rows.Add("41", "3", "401", "Cash", "100", "60", True, "40")
+            dtblL4.Rows.Add("42", "3", "402", "Bank", "50", "50", False, "0")
+            Dim cls As New ValsaNo.clsTrxEditCOAMapping
+            cls.gf_Initializeform(frm.Controls.Find("dgvTB", True)(0), frm.Controls.Find("dgvMapping", True)(0), frm.Controls.Find("dgvLevel2", True)(0), dgvLevel3, dgvLevel4)
+            cls.gf_InitializeDGVL4(dgvLevel4, dtblL4)
+            cls.gf_InitializeDGVL3(dgvLevel3, dtblL3)
+            dgvLevel4.Rows(0).Cells("Same").Selected = True
+
+            GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(dgvLevel4, New Object() {New DataGridViewCellEventArgs(dgvLevel4.Columns("Same").Index, 0)})
+
+            Assert.Equal(100.0, CDbl(dgvLevel4.Rows(0).Cells("SysManAmt").Value))
+            Assert.Equal(0.0, CDbl(dgvLevel4.Rows(0).Cells("Var").Value))
+            Assert.Equal(150.0, CDbl(dtblL3.Rows(0)("SysManAmt")))
+            Assert.Equal(0.0, CDbl(dgvLevel3.Rows(0).Cells("Var").Value))
+        End Using
+    End Sub
+
+End Class
