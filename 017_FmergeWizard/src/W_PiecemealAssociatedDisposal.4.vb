@@ -116,6 +116,92 @@ Partial Public Class W_PiecemealAssociatedDisposal
     End Sub
 
     ''' <summary>
+    ''' Reverses the earlier journal and OCI entry, then saves in one transaction the result, the
+    ''' acquisition journal ("TB") and the disposal journal ("AddDisposal") the goodwill schedule
+    ''' reads back for this type, the accounts and the OCI lines. It then writes the audit trail and
+    ''' hands the OCI and journal results on.
+    ''' </summary>
+    Private Sub WizardProgress_CloseFromNext(ByVal sender As System.Object, ByVal e As PageEventArgs) Handles WizardProgress.CloseFromNext
+        Try
+            ErrorProvider.Clear()
+            If clsData.gf_ValidateAllowProcessForm("GrpRestructuring", clsData.UserGroupId) = False Then
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+
+            GoodWillCode = 0
+            Dim ErrorMesg As String = ""
+            Dim gsEvent As String = ""
+            Dim strOCIError As String = ""
+            Dim strOCIJournal As String = ""
+            Dim chkReversal As New CheckBox
+            chkReversal.Checked = False
+
+            clsConnection.gf_BeginTrans()
+            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtJournal.Text, cboPeriod, chkReversal, Me.Name, ErrorMesg, False, gsEvent)
+            Dim blnOverWrite As Boolean = pclsDRAVEVIOForeignExchangeReserve.blnGotOverWriteJr
+            pclsWOCIMinorityShareofProfit.gs_ReversePreviousOCIJournal(chkReversal, cboEntity, cboGroup, cboPeriod, txtOCIEntry.Text, strOCIError, strOCIJournal, dgOCIResult, dgResult, blnOverWrite)
+
+            ' The header keeps the investment account and the group's acquisition figure negated
+            ' (the journal runs at rate 1), the proceeds, the three OCI amounts and the gain or loss.
+            With pclsWPiecemealAcquisitionGoodwill
+                .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numCostDisp, numPercentage, 0, GoodWillCode, dtpDate, _
+                                 iFinGoodWillCode, IsDBNumberNull(txtAcquisition.Text) * -1, 1, IsDBNumberNull(txtAcquisition.Text) * -1, IsDBNumberNull(numDisposalProceed.Text), _
+                                 IsDBNumberNull(numWriteOff.Text), IsDBNumberNull(numReserve.Text), IsDBNumberNull(numOtherGoodwill.Text), numGainLossDisposal, 0, _
+                                 0, txtJournal.Text, False, "", 0)
+                .gf_SaveGoodwill(dgAcquisitionII, "TB", cboPeriod, cboEntity, Me.Name, numCostDisp, numPercentage, 0, GoodWillCode, dtpDate)
+                .gf_SaveGoodwill(dgJournalII, "AddDisposal", cboPeriod, cboEntity, Me.Name, numCostDisp, numPercentage, 0, GoodWillCode, dtpDate)
+                ' Associates or JV equity, the gain or loss account, the OCI accounts and the net OCI.
+                .gf_SaveGoodwill(GoodWillCode, 0, rbtnAssociates.Checked, rbtnJVEquity.Checked, IsDBNumberNull(cboGain.Text("Fin_COA_Code")), 0, "0", 0, 0, False, 0, 0, _
+                                 IsDBNumberNull(cboGoodwill.Text("Fin_COA_Code")), IsDBNumberNull(cboReserve.Text("Fin_COA_Code")), IsDBNumberNull(cboOtherGoodwill.Text("Fin_COA_Code")), _
+                                 IsDBNumberNull(numOtherGoodwill.Text), "0", IsDBNumberNull(txtResultOCI.Text), 0, 0)
+                .gf_SaveGoodwillOCI(GoodWillCode, txtOCIEntry.Text, IsDBNumberNull(cboWriteOffOCISub.Text("Fin_OtherSubCategoryCode")), 0, IsDBNumberNull(numWriteOffTax.Text), _
+                                    IsDBNumberNull(cboReserveOCISub.Text("Fin_OtherSubCategoryCode")), 0, IsDBNumberNull(numReserveTax.Text), _
+                                    IsDBNumberNull(cboOtherGoodwillOCISub.Text("Fin_OtherSubCategoryCode")), 0, IsDBNumberNull(numOtherGoodwillTax.Text), 0, False, 0, 0, 0)
+            End With
+            clsConnection.gf_CommitTrans()
+
+            If dgOCIResult.RowCount > 0 Then
+                Dim numGroup As New FMerge_NumberBox
+                numGroup.Text = "1"
+                Dim assemOCI As New System.Reflection.AssemblyName()
+                assemOCI.CodeBase = Application.StartupPath & "\ValsaNo.dll"
+                Dim tOCI As System.Type = System.Reflection.Assembly.Load(assemOCI).GetType("ValsaNo.Trx_OthersComprehensiveIcome", True, True)
+                If Not tOCI Is Nothing Then
+                    Dim fOCI As Form = CType(Activator.CreateInstance(tOCI), Form)
+                    fOCI.StartPosition = FormStartPosition.CenterScreen
+                    CallByName(fOCI, "gf_LoadWizardResult", CallType.Method, dgOCIResult, cboEntity, cboGroup, cboPeriod, 0, txtOCIEntry.Text, False, False, "", strOCIError, strOCIJournal, numGroup, "OCI", True)
+                    CallByName(fOCI, "gf_LoadWizardResultBatch", CallType.Method)
+                End If
+            End If
+
+            If dgResult.RowCount > 0 Then
+                Dim iYear As String = ""
+                Dim iMonth As String = ""
+                clsExtended.gs_RetrieveFinancialYearNPeriod(cboPeriod.Text("Fin_Period_Code"), iYear, iMonth)
+                If clsExtended.gf_AuditTrialInsert(Me.Name, "", "", "", txtJournal.Text, "", "", cboGroup.Text, cboEntity.Text, "", "", iYear, iMonth, "", "Process Data", False, "") = False Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
+
+                Dim assemName As New System.Reflection.AssemblyName()
+                assemName.CodeBase = Application.StartupPath & "\ObreRix.exe"
+                Dim tType As System.Type = System.Reflection.Assembly.Load(assemName).GetType("ObreRix.Trx_JournalEntry", True, True)
+                If Not tType Is Nothing Then
+                    Dim fForm As Form = CType(Activator.CreateInstance(tType), Form)
+                    fForm.StartPosition = FormStartPosition.CenterScreen
+                    CallByName(fForm, "gf_LoadWizardResult", CallType.Method, dgResult, cboEntity, cboGroup, dtpDate, txtJournal.Text, _
+                               False, False, False, True, "", ErrorMesg, False, gsEvent)
+                    Me.Close()
+                End If
+            End If
+        Catch ex As Exception
+            ' The wizard stays on this page.
+            WizardProgress.IsValidating = False
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The OCI report buttons need report-only rights on GoodwillGrp and a chosen account, and
     ''' show the journal listing of that account.
     ''' </summary>
