@@ -1,0 +1,119 @@
+Imports FMergeBusiness
+Imports FMergeBusiness.clsData
+
+''' <summary>
+''' Key-financial journal screen. W_CopyJournalEntryData opens it by name, hands it the copied
+''' journal through gf_LoadWizardResult and saves it with gf_LoadWizardResultBatch.
+''' </summary>
+Public Class Trx_KeyFinancial_JEntry
+
+#Region "Private Variables"
+    Private pclsTrxKeyFinancial_JEntry As New clsTrxKeyFinancial_JEntry
+    Private pclsJournal As New clsJournalEntry
+    ''' <summary>
+    ''' Code of the journal being replaced; empty for a new journal.
+    ''' </summary>
+    Private sFinCode As String = ""
+    ''' <summary>
+    ''' Journal number of the consolidation journal this one was copied from.
+    ''' </summary>
+    Private sMainJEJournalNo As String = ""
+    Private ErrorProvider As New ErrorProvider()
+#End Region
+
+#Region "Wizard Function"
+    ''' <summary>
+    ''' The wizard's lookup is a reporting group. The result grid has account, description, debit
+    ''' and credit columns; each account takes its default segments as a typed account does.
+    ''' sJournalNo, blnCheckBatch and sFinJournalCode are what the wizard's reversal of the
+    ''' previous journal gave back; blnCheckBatch only told that reversal not to ask.
+    ''' </summary>
+    Public Function gf_LoadWizardResult(ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, _
+                                        ByRef cboWizardGroup As DrateTix.FMerge_LookUp, _
+                                        ByRef dtpWizardDate As FMergeControl.FMerge_DatePicker, _
+                                        ByRef sAggregateCode As String, _
+                                        ByRef blnChkReminder As Boolean, _
+                                        ByRef blnShow As Boolean, _
+                                        ByRef sRemark As String, _
+                                        ByRef sJournalNo As String, _
+                                        ByRef blnCheckBatch As Boolean, _
+                                        ByRef sFinJournalCode As String, _
+                                        ByRef blnAutoReversal As Boolean, _
+                                        ByRef blnReclassType As Boolean, _
+                                        ByRef sConsolJournalNo As String) As Boolean
+        Try
+            If blnShow = True Then
+                Me.Show()
+            Else
+                Me.Hide()
+            End If
+
+            pclsTrxKeyFinancial_JEntry.gf_IntializeForm(dgvSummary, dgvDetails, cboEntity, cboInvestingCo, txtJournalNo, cboPeriod)
+
+            sFinCode = sFinJournalCode
+            sMainJEJournalNo = sConsolJournalNo
+            If sJournalNo <> "" Then txtJournalNo.Text = sJournalNo
+            txtRemarks.Text = sRemark
+            txtAggregate.Text = sAggregateCode
+            chkReminder.Checked = blnChkReminder
+            chkAutoReversal.Checked = blnAutoReversal
+            chkReclassType.Checked = blnReclassType
+
+            cboEntity.Text = ""
+            cboInvestingCo.ReturnID(IsDBStrNull(cboWizardGroup.Text("Fin_BI_ReportingCode")), "Fin_BI_ReportingCode")
+            dtpDate.Value = dtpWizardDate.Value
+
+            Dim rowDetails As DataGridViewRow
+            dgvDetails.Rows.Clear()
+
+            For iRow As Integer = 0 To dgResult.Rows.Count - 1
+                If Not dgResult.Rows(iRow).IsNewRow Then
+                    dgvDetails.Rows.Add(1)
+                    rowDetails = dgvDetails.Rows(dgvDetails.Rows.Count - 1)
+                    rowDetails.Cells(0).Tag = dgResult.Rows(iRow).Cells("Fin_COA_Code").Tag
+                    rowDetails.Cells(0).Value = dgResult.Rows(iRow).Cells("Fin_COA_Code").Value
+                    rowDetails.Cells(1).Tag = dgResult.Rows(iRow).Cells("Fin_COA_Code").Tag
+                    rowDetails.Cells(1).Value = dgResult.Rows(iRow).Cells("Description").Value
+
+                    ' The default segments are written to the row of the selected cell.
+                    dgvDetails.ClearSelection()
+                    rowDetails.Cells(0).Selected = True
+                    pclsTrxKeyFinancial_JEntry.RetrieveDefaultCustLocAssetBusiness(cboEntity, cboInvestingCo, dgvDetails, IsDBStrNull(rowDetails.Cells(0).Tag))
+
+                    rowDetails.Cells(2).Value = clsExtended.FormatNumber(dgResult.Rows(iRow).Cells("Debit").Value, False)
+                    rowDetails.Cells(3).Value = clsExtended.FormatNumber(dgResult.Rows(iRow).Cells("Credit").Value, False)
+                End If
+            Next
+            dgvDetails.ClearSelection()
+
+            pclsJournal.gf_TotalDebitCredit(dgvDetails, txtTotalDebit, txtTotalCredit, txtDiff)
+            Return True
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Validates and saves the loaded journal, then closes the screen. Returns the batch error
+    ''' text left by the validation, or the exception message; "" when nothing was reported.
+    ''' </summary>
+    Public Function gf_LoadWizardResultBatch() As String
+        Try
+            gf_LoadWizardResultBatch = ""
+
+            With pclsTrxKeyFinancial_JEntry
+                ' A blank sFinCode is passed as 0, which marks a new journal.
+                If .gf_Validate(dgvDetails, txtTotalDebit, txtTotalCredit, cboInvestingCo, cboEntity, ErrorProvider, txtJournalNo, dtpDate, IIf(sFinCode = "", 0, sFinCode), gf_LoadWizardResultBatch, chkAutoReversal.Checked, chkReclassType.Checked) Then
+                    If .gf_SaveRecord(sFinCode, dgvDetails, cboEntity, cboInvestingCo, dtpDate, txtRemarks, sMainJEJournalNo, txtJournalNo, txtAggregate, chkReminder, chkAutoReversal, ErrorProvider, chkReclassType, Me.Name) Then
+                        Me.Close()
+                    End If
+                End If
+            End With
+        Catch ex As Exception
+            gf_LoadWizardResultBatch = ex.Message
+        End Try
+    End Function
+#End Region
+
+End Class
