@@ -370,15 +370,22 @@ Partial Public Class Trx_JournalEntry
 #Region "dgvSummary"
 
     Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
+        ps_NewEntry()
+        cboInvestingCo.Focus()
+        mblnDirty = Modified.No
+        tabInfomation.SelectTab("tabpDetails")
+    End Sub
+
+    ''' <summary>
+    ''' Empties the details for a new journal.
+    ''' </summary>
+    Private Sub ps_NewEntry()
         pclsJournal.gf_ClearForm(Me)
         ClearForm()
         bIsLoadForm = True
         pclsJournal.gf_IntializeForm(dgvSummary, dgvDetails, cboEntity, cboInvestingCo, txtJournalNo, chkIncludeSegment, cboPeriod, cboAggregate)
         bIsLoadForm = False
         DeleteDirty = 0
-        cboInvestingCo.Focus()
-        mblnDirty = Modified.No
-        tabInfomation.SelectTab("tabpDetails")
     End Sub
 
     ''' <summary>
@@ -427,12 +434,7 @@ Partial Public Class Trx_JournalEntry
 
     Private Sub tlbBsForm_ToolBarbtnSaveNNew_Click() Handles tlbBsForm.ToolBarbtnSaveNNew_Click
         If pf_SaveJournal() Then
-            pclsJournal.gf_ClearForm(Me)
-            ClearForm()
-            bIsLoadForm = True
-            pclsJournal.gf_IntializeForm(dgvSummary, dgvDetails, cboEntity, cboInvestingCo, txtJournalNo, chkIncludeSegment, cboPeriod, cboAggregate)
-            bIsLoadForm = False
-            DeleteDirty = 0
+            ps_NewEntry()
             cboInvestingCo.Focus()
             tabInfomation.SelectTab("tabpDetails")
             mblnDirty = Modified.No
@@ -464,13 +466,8 @@ Partial Public Class Trx_JournalEntry
         If clsData.gf_CloseForm(mblnDirty) = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNNew_Click()
         Else
-            pclsJournal.gf_ClearForm(Me)
-            ClearForm()
-            bIsLoadForm = True
-            pclsJournal.gf_IntializeForm(dgvSummary, dgvDetails, cboEntity, cboInvestingCo, txtJournalNo, chkIncludeSegment, cboPeriod, cboAggregate)
-            bIsLoadForm = False
+            ps_NewEntry()
             mblnDirty = Modified.No
-            DeleteDirty = 0
         End If
     End Sub
 

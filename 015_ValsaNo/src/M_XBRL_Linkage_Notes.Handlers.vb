@@ -303,37 +303,48 @@ Partial Public Class M_XBRL_Linkage_Notes
     End Sub
 
     Private Sub dgvCategory_CellEndEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvCategory.CellEndEdit
-        With dgvCategory
+        If ls_ResetLookupCells(dgvCategory, e, "Worksheet", "XBRLCategory") Then
+            pclsMXBRLLinkageNotes.gf_GetXBRLElemntDescCat(dgvCategory, e.ColumnIndex, e.RowIndex)
+            bCellIsChange = False
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Clears the cell error and, while a change in the parent or child lookup column is pending, resets the
+    ''' child column and the element text; returns True when the element description is to be retrieved.
+    ''' </summary>
+    Private Function ls_ResetLookupCells(ByVal dgv As DataGridView, ByVal e As DataGridViewCellEventArgs, ByVal strParentCol As String, ByVal strChildCol As String) As Boolean
+        With dgv
             If .SelectedCells.Count > 0 Then
                 .SelectedCells(0).ErrorText = ""
                 If e.ColumnIndex = 2 Or e.ColumnIndex = 3 Then
                     If bCellIsChange Then
-                        If e.ColumnIndex = .Columns("Worksheet").Index Then
-                            .Rows(e.RowIndex).Cells("XBRLCategory").Value = ""
-                            .Rows(e.RowIndex).Cells("XBRLCategory").Tag = ""
-                            If .Rows(e.RowIndex).Cells("Worksheet").Tag <> "" Then
-                                .Rows(e.RowIndex).Cells("XBRLCategory").ReadOnly = False
-                                .Rows(e.RowIndex).Cells("XBRLCategory").Style.BackColor = Color.White
+                        If e.ColumnIndex = .Columns(strParentCol).Index Then
+                            .Rows(e.RowIndex).Cells(strChildCol).Value = ""
+                            .Rows(e.RowIndex).Cells(strChildCol).Tag = ""
+                            If .Rows(e.RowIndex).Cells(strParentCol).Tag <> "" Then
+                                .Rows(e.RowIndex).Cells(strChildCol).ReadOnly = False
+                                .Rows(e.RowIndex).Cells(strChildCol).Style.BackColor = Color.White
                             Else
-                                .Rows(e.RowIndex).Cells("XBRLCategory").ReadOnly = True
-                                .Rows(e.RowIndex).Cells("XBRLCategory").Style.BackColor = Color.Beige
+                                .Rows(e.RowIndex).Cells(strChildCol).ReadOnly = True
+                                .Rows(e.RowIndex).Cells(strChildCol).Style.BackColor = Color.Beige
                             End If
                             .Rows(e.RowIndex).Cells("ElementText").Value = ""
                         End If
-                        If e.ColumnIndex = .Columns("XBRLCategory").Index Then
+                        If e.ColumnIndex = .Columns(strChildCol).Index Then
                             .Rows(e.RowIndex).Cells("ElementText").Value = ""
-                            If .Rows(e.RowIndex).Cells("Worksheet").Tag <> "" Then
-                                .Rows(e.RowIndex).Cells("XBRLCategory").ReadOnly = False
-                                .Rows(e.RowIndex).Cells("XBRLCategory").Style.BackColor = Color.White
+                            If .Rows(e.RowIndex).Cells(strParentCol).Tag <> "" Then
+                                .Rows(e.RowIndex).Cells(strChildCol).ReadOnly = False
+                                .Rows(e.RowIndex).Cells(strChildCol).Style.BackColor = Color.White
                             End If
                         End If
-                        pclsMXBRLLinkageNotes.gf_GetXBRLElemntDescCat(dgvCategory, e.ColumnIndex, e.RowIndex)
-                        bCellIsChange = False
+                        Return True
                     End If
                 End If
             End If
         End With
-    End Sub
+        Return False
+    End Function
 
     Private Sub dgvCategory_CellLeave(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvCategory.CellLeave
         dgvCategory_CellEndEdit(sender, e)
@@ -365,36 +376,10 @@ Partial Public Class M_XBRL_Linkage_Notes
     End Sub
 
     Private Sub dgvItem_CellEndEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvItem.CellEndEdit
-        With dgvItem
-            If .SelectedCells.Count > 0 Then
-                .SelectedCells(0).ErrorText = ""
-                If e.ColumnIndex = 2 Or e.ColumnIndex = 3 Then
-                    If bCellIsChange Then
-                        If e.ColumnIndex = .Columns("Section").Index Then
-                            .Rows(e.RowIndex).Cells("XBRLItem").Value = ""
-                            .Rows(e.RowIndex).Cells("XBRLItem").Tag = ""
-                            If .Rows(e.RowIndex).Cells("Section").Tag <> "" Then
-                                .Rows(e.RowIndex).Cells("XBRLItem").ReadOnly = False
-                                .Rows(e.RowIndex).Cells("XBRLItem").Style.BackColor = Color.White
-                            Else
-                                .Rows(e.RowIndex).Cells("XBRLItem").ReadOnly = True
-                                .Rows(e.RowIndex).Cells("XBRLItem").Style.BackColor = Color.Beige
-                            End If
-                            .Rows(e.RowIndex).Cells("ElementText").Value = ""
-                        End If
-                        If e.ColumnIndex = .Columns("XBRLItem").Index Then
-                            .Rows(e.RowIndex).Cells("ElementText").Value = ""
-                            If .Rows(e.RowIndex).Cells("Section").Tag <> "" Then
-                                .Rows(e.RowIndex).Cells("XBRLItem").ReadOnly = False
-                                .Rows(e.RowIndex).Cells("XBRLItem").Style.BackColor = Color.White
-                            End If
-                        End If
-                        pclsMXBRLLinkageCOA.gf_GetXBRLElemntDesc(dgvItem, e.ColumnIndex, e.RowIndex)
-                        bCellIsChange = False
-                    End If
-                End If
-            End If
-        End With
+        If ls_ResetLookupCells(dgvItem, e, "Section", "XBRLItem") Then
+            pclsMXBRLLinkageCOA.gf_GetXBRLElemntDesc(dgvItem, e.ColumnIndex, e.RowIndex)
+            bCellIsChange = False
+        End If
     End Sub
 
     Private Sub dgvItem_CellLeave(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvItem.CellLeave
@@ -466,35 +451,37 @@ Partial Public Class M_XBRL_Linkage_Notes
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
-        With pclsMXBRLLinkageNotes
-            If pclsMXBRLLinkageCOA.gf_ValidateUserSecurities(True) Then
-                If .gf_Validate(objErrorProvider, Me.txtCode, Me.txtDesc, sFinCode, Me.cboObreRixSource, Me.tabXBRL, Me.cboTemplate, Me.cboXBRLSet, Me.cboNotesMainCategory, Me.cboNTFSSubCategory, Me.chkDisableXBRLCat, Me.cboXBRLWorksheet, Me.cboXBRLCategory, Me.cboNTFSMainTransaction, Me.cboNTFSSubTransFrom, Me.cboNTFSSubTransTo, Me.cboXBRLSection, Me.cboXBRLItem, chkNotDefaultValueType, cboValueType, dgvCategory, lblEntityCategory, dgvItem, lblEntityItem) Then
-                    If .gf_SaveRecord(sFinCode, Me.txtCode, Me.txtDesc, Me.cboObreRixSource, Me.cboTemplate, Me.cboNTFSSubCategory, Me.chkDisableXBRLCat, Me.cboXBRLCategory, Me.cboNTFSSubTransFrom, Me.cboNTFSSubTransTo, Me.cboXBRLItem, Me.cboNature, chkNotDefaultValueType, Me.cboValueType, Me.dgvCategory, dgvItem, Me.Name) Then
-                        mblnDirty = clsData.Modified.No
-                        Me.Close()
-                    End If
-                End If
-            End If
-        End With
+        If ls_ValidateNSave() Then
+            mblnDirty = clsData.Modified.No
+            Me.Close()
+        End If
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnSaveNNew_Click() Handles tlbBsForm.ToolBarbtnSaveNNew_Click
+        If ls_ValidateNSave() Then
+            bIsLoadForm = True
+            pclsMXBRLLinkageNotes.gf_ClearForm(Me)
+            gs_ClearForm()
+            pclsMXBRLLinkageNotes.gf_IntializeForm(dgvSummary, cboObreRixSource, cboTemplate, cboXBRLSet, cboNature, dgvItem, cboValueType, dgvCategory)
+            bIsLoadForm = False
+            txtCode.Focus()
+            mblnDirty = clsData.Modified.No
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Rights, validation and save shared by Save & Close and Save & New.
+    ''' </summary>
+    Private Function ls_ValidateNSave() As Boolean
         With pclsMXBRLLinkageNotes
             If pclsMXBRLLinkageCOA.gf_ValidateUserSecurities(True) Then
                 If .gf_Validate(objErrorProvider, Me.txtCode, Me.txtDesc, sFinCode, Me.cboObreRixSource, Me.tabXBRL, Me.cboTemplate, Me.cboXBRLSet, Me.cboNotesMainCategory, Me.cboNTFSSubCategory, Me.chkDisableXBRLCat, Me.cboXBRLWorksheet, Me.cboXBRLCategory, Me.cboNTFSMainTransaction, Me.cboNTFSSubTransFrom, Me.cboNTFSSubTransTo, Me.cboXBRLSection, Me.cboXBRLItem, chkNotDefaultValueType, cboValueType, dgvCategory, lblEntityCategory, dgvItem, lblEntityItem) Then
-                    If .gf_SaveRecord(sFinCode, Me.txtCode, Me.txtDesc, Me.cboObreRixSource, Me.cboTemplate, Me.cboNTFSSubCategory, Me.chkDisableXBRLCat, Me.cboXBRLCategory, Me.cboNTFSSubTransFrom, Me.cboNTFSSubTransTo, Me.cboXBRLItem, Me.cboNature, chkNotDefaultValueType, Me.cboValueType, Me.dgvCategory, dgvItem, Me.Name) Then
-                        bIsLoadForm = True
-                        pclsMXBRLLinkageNotes.gf_ClearForm(Me)
-                        gs_ClearForm()
-                        pclsMXBRLLinkageNotes.gf_IntializeForm(dgvSummary, cboObreRixSource, cboTemplate, cboXBRLSet, cboNature, dgvItem, cboValueType, dgvCategory)
-                        bIsLoadForm = False
-                        txtCode.Focus()
-                        mblnDirty = clsData.Modified.No
-                    End If
+                    Return .gf_SaveRecord(sFinCode, Me.txtCode, Me.txtDesc, Me.cboObreRixSource, Me.cboTemplate, Me.cboNTFSSubCategory, Me.chkDisableXBRLCat, Me.cboXBRLCategory, Me.cboNTFSSubTransFrom, Me.cboNTFSSubTransTo, Me.cboXBRLItem, Me.cboNature, chkNotDefaultValueType, Me.cboValueType, Me.dgvCategory, dgvItem, Me.Name)
                 End If
             End If
         End With
-    End Sub
+        Return False
+    End Function
 
     ''' <summary>
     ''' iClickTime is 1 only while this handler runs, so tabpDetails_Leave neither prompts nor clears.

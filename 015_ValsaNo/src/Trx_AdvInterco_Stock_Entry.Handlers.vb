@@ -239,30 +239,8 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
             With objDataGrid
                 ' A single column means the grid's real columns are not built yet.
                 If .ColumnCount = 1 Then Exit Sub
-                Try
-                    If .Rows(e.RowIndex).Cells("ManualValue").Value = False Then
-                        .Rows(e.RowIndex).Cells("Value").ReadOnly = True
-                        .Rows(e.RowIndex).Cells("Value").Style.BackColor = Color.Beige
-                    Else
-                        .Rows(e.RowIndex).Cells("Value").ReadOnly = False
-                        .Rows(e.RowIndex).Cells("Value").Style.BackColor = Color.White
-                    End If
-                Catch ex As Exception
-                    .Rows(e.RowIndex).Cells("Value").ReadOnly = True
-                    .Rows(e.RowIndex).Cells("Value").Style.BackColor = Color.Beige
-                End Try
-                Try
-                    If .Rows(e.RowIndex).Cells("ManualRate").Value = False Then
-                        .Rows(e.RowIndex).Cells("Rate").ReadOnly = True
-                        .Rows(e.RowIndex).Cells("Rate").Style.BackColor = Color.Beige
-                    Else
-                        .Rows(e.RowIndex).Cells("Rate").ReadOnly = False
-                        .Rows(e.RowIndex).Cells("Rate").Style.BackColor = Color.White
-                    End If
-                Catch ex As Exception
-                    .Rows(e.RowIndex).Cells("Rate").ReadOnly = True
-                    .Rows(e.RowIndex).Cells("Rate").Style.BackColor = Color.Beige
-                End Try
+                ls_LockUnlessManual(objDataGrid, e.RowIndex, "ManualValue", "Value")
+                ls_LockUnlessManual(objDataGrid, e.RowIndex, "ManualRate", "Rate")
                 .Rows(e.RowIndex).Cells("LocalValue").ReadOnly = True
                 .Rows(e.RowIndex).Cells("LocalValue").Style.BackColor = Color.Beige
             End With
@@ -291,18 +269,7 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
                     End If
                 End If
 
-                Try
-                    If .Item(.Columns("ManualValue").Index, e.RowIndex).Value = False Then
-                        .Item(.Columns("Value").Index, e.RowIndex).Style.BackColor = Color.Beige
-                        .Item(.Columns("Value").Index, e.RowIndex).ReadOnly = True
-                    Else
-                        .Item(.Columns("Value").Index, e.RowIndex).Style.BackColor = Color.White
-                        .Item(.Columns("Value").Index, e.RowIndex).ReadOnly = False
-                    End If
-                Catch ex As Exception
-                    .Item(.Columns("Value").Index, e.RowIndex).Style.BackColor = Color.Beige
-                    .Item(.Columns("Value").Index, e.RowIndex).ReadOnly = True
-                End Try
+                ls_LockUnlessManual(objDataGrid, e.RowIndex, "ManualValue", "Value")
 
                 Try
                     If .Item(.Columns("ManualRate").Index, e.RowIndex).Value = False Then
@@ -357,6 +324,26 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
             End With
         Catch ex As Exception
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Locks the cell unless its manual flag is set; a flag that cannot be compared locks it too.
+    ''' </summary>
+    Private Sub ls_LockUnlessManual(ByVal objDataGrid As FMerge_DataGridViewEntry, ByVal intRow As Integer, ByVal strFlagCol As String, ByVal strCol As String)
+        With objDataGrid.Rows(intRow).Cells(strCol)
+            Try
+                If objDataGrid.Rows(intRow).Cells(strFlagCol).Value = False Then
+                    .ReadOnly = True
+                    .Style.BackColor = Color.Beige
+                Else
+                    .ReadOnly = False
+                    .Style.BackColor = Color.White
+                End If
+            Catch ex As Exception
+                .ReadOnly = True
+                .Style.BackColor = Color.Beige
+            End Try
+        End With
     End Sub
 
     Private Sub dgCommonCellValueChanged(ByVal objDataGrid As FMerge_DataGridViewEntry, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)

@@ -9,20 +9,16 @@ Public Class NewCompanyWizardTests
     <Fact>
     Public Sub CompanyInfoNextRefusesABlankCompanyNameAndStaysOnThePage()
         Using frm As New FmergeWizard.W_NewCompany
-            ' The form's layout is not in the project, so the test gives it the controls this page uses.
+            ' Shown, so that a page's Visible tells whether WizardShow showed it.
+            frm.Show()
             Dim tp As Type = GetType(FmergeWizard.W_NewCompany)
             Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
-            For Each sPage As String In New String() {"grpbWelcome", "grpbCompanyInfo", "grpbFinPeriod", "grpbTransaction", "grpbCashFlow", "grpbProgress", "grpbRetainEarning", "grpbFinish"}
-                tp.GetProperty(sPage, flags).SetValue(frm, New GroupBox With {.Name = sPage})
-            Next
-            Dim txtCompanyName As New FMerge_TextBox With {.Name = "txtCompanyName"}
-            tp.GetProperty("txtCompanyName", flags).SetValue(frm, txtCompanyName)
-            Dim errProvider As New ErrorProvider
-            tp.GetProperty("ErrorProvider", flags).SetValue(frm, errProvider)
+            Dim txtCompanyName As FMerge_TextBox = tp.GetProperty("txtCompanyName", flags).GetValue(frm)
+            Dim errProvider As ErrorProvider = tp.GetProperty("ErrorProvider", flags).GetValue(frm)
             Dim btnNextClick As MethodInfo = tp.GetMethod("WizardNextButton_Click", flags)
 
-            btnNextClick.Invoke(frm, New Object() {New Button With {.Name = "btnWelcomeNext"}, EventArgs.Empty})
-            btnNextClick.Invoke(frm, New Object() {New Button With {.Name = "btnCompanyInfoNext"}, EventArgs.Empty})
+            btnNextClick.Invoke(frm, New Object() {tp.GetProperty("btnWelcomeNext", flags).GetValue(frm), EventArgs.Empty})
+            btnNextClick.Invoke(frm, New Object() {tp.GetProperty("btnCompanyInfoNext", flags).GetValue(frm), EventArgs.Empty})
 
             Assert.Equal(FMergeBusiness.clsError.resourcesError.GetString("GrpNameBlank"), errProvider.GetError(txtCompanyName))
             Assert.True(CType(tp.GetProperty("grpbCompanyInfo", flags).GetValue(frm), GroupBox).Visible)
