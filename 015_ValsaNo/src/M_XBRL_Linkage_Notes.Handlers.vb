@@ -129,17 +129,24 @@ Partial Public Class M_XBRL_Linkage_Notes
         End If
     End Sub
 
-    Private Sub cboXBRLSet_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboXBRLSet.DataCompleteBinding
-        Dim dgv As DataGridView = cboXBRLSet.frmLookUpDGV.dgvLookUp
+    ''' <summary>
+    ''' Lays out an XBRL lookup: its key columns and RowNo hidden, code and description headed after the caption.
+    ''' </summary>
+    Private Sub ls_XBRLLookUpColumns(ByVal cboLookUp As DrateTix.FMerge_LookUp, ByVal strCaption As String, ByVal ParamArray strHiddenCols() As String)
+        Dim dgv As DataGridView = cboLookUp.frmLookUpDGV.dgvLookUp
 
-        dgv.Columns("Fin_XBRL_Set_Code").Visible = False
+        For Each strCol As String In strHiddenCols
+            dgv.Columns(strCol).Visible = False
+        Next
         dgv.Columns("RowNo").Visible = False
-        dgv.Columns("Code").HeaderText = "XBRL Set Code"
+        dgv.Columns("Code").HeaderText = strCaption & " Code"
         dgv.Columns("Code").Width = 140
-        dgv.Columns("Description").HeaderText = "XBRL Set"
+        dgv.Columns("Description").HeaderText = strCaption
         dgv.Columns("Description").Width = 150
+    End Sub
 
-        dgv = Nothing
+    Private Sub cboXBRLSet_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboXBRLSet.DataCompleteBinding
+        ls_XBRLLookUpColumns(cboXBRLSet, "XBRL Set", "Fin_XBRL_Set_Code")
     End Sub
 
     ''' <summary>
@@ -173,17 +180,7 @@ Partial Public Class M_XBRL_Linkage_Notes
     End Sub
 
     Private Sub cboXBRLWorksheet_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboXBRLWorksheet.DataCompleteBinding
-        Dim dgv As DataGridView = cboXBRLWorksheet.frmLookUpDGV.dgvLookUp
-
-        dgv.Columns("Fin_XBRL_MainCat_Code").Visible = False
-        dgv.Columns("Fin_XBRL_Set_Code").Visible = False
-        dgv.Columns("RowNo").Visible = False
-        dgv.Columns("Code").HeaderText = "XBRL Worksheet Code"
-        dgv.Columns("Code").Width = 140
-        dgv.Columns("Description").HeaderText = "XBRL Worksheet"
-        dgv.Columns("Description").Width = 150
-
-        dgv = Nothing
+        ls_XBRLLookUpColumns(cboXBRLWorksheet, "XBRL Worksheet", "Fin_XBRL_MainCat_Code", "Fin_XBRL_Set_Code")
     End Sub
 
     Private Sub cboXBRLWorksheet_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboXBRLWorksheet.TextChanged
@@ -201,17 +198,7 @@ Partial Public Class M_XBRL_Linkage_Notes
     End Sub
 
     Private Sub cboXBRLSection_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboXBRLSection.DataCompleteBinding
-        Dim dgv As DataGridView = cboXBRLSection.frmLookUpDGV.dgvLookUp
-
-        dgv.Columns("Fin_XBRL_Section_Code").Visible = False
-        dgv.Columns("Fin_XBRL_Set_Code").Visible = False
-        dgv.Columns("RowNo").Visible = False
-        dgv.Columns("Code").HeaderText = "XBRL Section Code"
-        dgv.Columns("Code").Width = 140
-        dgv.Columns("Description").HeaderText = "XBRL Section"
-        dgv.Columns("Description").Width = 150
-
-        dgv = Nothing
+        ls_XBRLLookUpColumns(cboXBRLSection, "XBRL Section", "Fin_XBRL_Section_Code", "Fin_XBRL_Set_Code")
     End Sub
 
     Private Sub cboXBRLSection_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboXBRLSection.TextChanged
@@ -229,16 +216,7 @@ Partial Public Class M_XBRL_Linkage_Notes
     End Sub
 
     Private Sub cboXBRLCategory_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboXBRLCategory.DataCompleteBinding
-        Dim dgv As DataGridView = cboXBRLCategory.frmLookUpDGV.dgvLookUp
-
-        dgv.Columns("Fin_XBRL_SubCat_Code").Visible = False
-        dgv.Columns("RowNo").Visible = False
-        dgv.Columns("Code").HeaderText = "XBRL Category Code"
-        dgv.Columns("Code").Width = 140
-        dgv.Columns("Description").HeaderText = "XBRL Category"
-        dgv.Columns("Description").Width = 150
-
-        dgv = Nothing
+        ls_XBRLLookUpColumns(cboXBRLCategory, "XBRL Category", "Fin_XBRL_SubCat_Code")
     End Sub
 
     Private Sub cboXBRLCategory_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboXBRLCategory.TextChanged
@@ -253,16 +231,7 @@ Partial Public Class M_XBRL_Linkage_Notes
     End Sub
 
     Private Sub cboXBRLItem_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboXBRLItem.DataCompleteBinding
-        Dim dgv As DataGridView = cboXBRLItem.frmLookUpDGV.dgvLookUp
-
-        dgv.Columns("Fin_XBRL_Item_Code").Visible = False
-        dgv.Columns("RowNo").Visible = False
-        dgv.Columns("Code").HeaderText = "XBRL Item Code"
-        dgv.Columns("Code").Width = 140
-        dgv.Columns("Description").HeaderText = "XBRL Item"
-        dgv.Columns("Description").Width = 150
-
-        dgv = Nothing
+        ls_XBRLLookUpColumns(cboXBRLItem, "XBRL Item", "Fin_XBRL_Item_Code")
     End Sub
 
     ''' <summary>

@@ -306,7 +306,7 @@ CleanUp:
         numSubsiSharePurchase.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(numSubsiSharePurchase.Text), False)
     End Sub
 
-    Private Sub numSharePurchase_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub numSharePurchase_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles numSharePurchase.Validated
         numSharePurchase.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(numSharePurchase.Text), False)
     End Sub
 

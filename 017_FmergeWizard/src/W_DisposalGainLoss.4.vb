@@ -61,7 +61,7 @@ Partial Public Class W_DisposalGainLoss
         pf_ComputeRemainCOI = nInvestmentCost
     End Function
 
-    Private Sub btnRemainGainRecognised_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnRemainGainRecognised_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemainGainRecognised.Click
         Dim nAmount As Double
         Dim nRemainCOI As Double
         Dim nRemainFairValue As Double
@@ -199,7 +199,7 @@ Partial Public Class W_DisposalGainLoss
         End Try
     End Sub
 
-    Private Sub btnGoodwillAcqReport_Click(ByVal sender As System.Object)
+    Private Sub btnGoodwillAcqReport_Click(ByVal sender As System.Object) Handles btnGoodwillAcqReport.Click
         ErrorProvider.Clear()
         If pclsWPiecemealAcquisitionGoodwill.gf_ValidateReportOnlyUserSecurities("GoodwillGrp") = False Then
             Return
@@ -213,7 +213,7 @@ Partial Public Class W_DisposalGainLoss
         pclsWDisposalGainLoss.gf_ProcessGoodwillReport(ErrorProvider, New Rpt_Container(), cboGroup, cboEntity, cboPeriod, cboGoodwillAcq, cboAccImpairmentGoodwill)
     End Sub
 
-    Private Sub btnWriteOffOCI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnWriteOffOCI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWriteOffOCI.Click
         ErrorProvider.Clear()
         Dim nOCIWriteOffAmt As Double
         If pclsWPiecemealAcquisitionGoodwill.gf_ValidateBatchProcessUserSecurities("GrpRestructuring") = False Then
@@ -237,7 +237,7 @@ Partial Public Class W_DisposalGainLoss
         pf_ComputeWriteOffOCINCIAmtTextChangedDetail()
     End Sub
 
-    Private Sub btnReserveOCI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnReserveOCI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReserveOCI.Click
         ErrorProvider.Clear()
         Dim nOCIWriteOffAmt As Double
         If pclsWPiecemealAcquisitionGoodwill.gf_ValidateBatchProcessUserSecurities("GrpRestructuring") = False Then
@@ -258,7 +258,7 @@ Partial Public Class W_DisposalGainLoss
         pf_ComputeReserveOCINCIAmtTextChangedDetail()
     End Sub
 
-    Private Sub btnOtherGoodwillOCI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnOtherGoodwillOCI_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOtherGoodwillOCI.Click
         ErrorProvider.Clear()
         Dim nOCIWriteOffAmt As Double
         If pclsWPiecemealAcquisitionGoodwill.gf_ValidateBatchProcessUserSecurities("GrpRestructuring") = False Then

@@ -337,7 +337,7 @@ Partial Public Class W_DisposalGainLoss
     ''' </summary>
     Private Sub WizardAcquisitionI_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionI.CloseFromNext
         ErrorProvider.Clear()
-        If pf_SelectedAcquisitionRow() Is Nothing OrElse pf_CountSelected() <> 1 Then
+        If pf_CountSelected() <> 1 Then
             pf_StopPage(WizardAcquisitionI, dgAcquisitionI, "W_AcquisitionGoodWillTB")
         Else
             pf_NextPage(WizardAcquisitionI, WizardAcquisitionII)
@@ -359,7 +359,8 @@ Partial Public Class W_DisposalGainLoss
 
     ''' <summary>
     ''' Loads the ticked trial balance; the first balance sheet row with a rate gives the closing
-    ''' rate, which numAcqClosingRate_TextChanged spreads over the grid.
+    ''' rate, which numAcqClosingRate_TextChanged spreads over the grid, and the first equity profit
+    ''' and loss row with a rate the average rate.
     ''' </summary>
     Private Sub WizardAcquisitionII_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardAcquisitionII.ShowFromNext
         Try
@@ -371,6 +372,13 @@ Partial Public Class W_DisposalGainLoss
                 If tbRow.Cells("Type").Value = "BS" AndAlso IsDBNumberNull(tbRow.Cells("Rate").Value) > 0 Then
                     numAcqClosingRate.Text = CStr(tbRow.Cells("Rate").Value)
                     clsExtend.gf_NumBoxFormatNumber(numAcqClosingRate, numAcqClosingRate.DecimalPoint, True)
+                    Exit For
+                End If
+            Next
+            For Each tbRow As DataGridViewRow In dgAcquisitionII.Rows
+                If tbRow.Cells("Type").Value = "PL" AndAlso tbRow.Cells("COA_LevelOne_Code").Value > 59 AndAlso IsDBNumberNull(tbRow.Cells("Rate").Value) > 0 Then
+                    numAcqAvrRate.Text = CStr(tbRow.Cells("Rate").Value)
+                    clsExtend.gf_NumBoxFormatNumber(numAcqAvrRate, numAcqAvrRate.DecimalPoint, True)
                     Exit For
                 End If
             Next
