@@ -51,6 +51,16 @@ Public Class Rpt_Container
         Private Shared gResourcesManager As System.Resources.ResourceManager
     End Class
 
+    ''' <summary>
+    ''' Period basis of a report, as gf_ProcessReportRatio reads it: 0 year to date by period,
+    ''' 1 by quarter, 2 by year.
+    ''' </summary>
+    Public Enum Rpt_TrialBalance_ReportType
+        All = 0
+        Quarterly = 1
+        Annually = 2
+    End Enum
+
     Private Sub PrintPreviewToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PrintPreviewToolStripMenuItem.Click
         Dim I As Integer
         Dim rptObject As ReportViewer

@@ -45,13 +45,13 @@ Public Class Rpt_Ratio_NetWorkingCapital
             ' earlier value.
             pf_TransactionType()
             pf_Percentage()
-            ' This call matches the one in ProcessClick except for the ninth argument, which is
+            ' This call matches the one in ProcessClick except for the twelfth argument, which is
             ' True here and False there. Only this path reads the returned data set.
             Dim dtsRptData As DataSet = pclsTrialBalance.gf_ProcessReportRatio(Nothing, objReport, cboFromPeriod, _
                                                                               cboToPeriod, _
                                                                               cboEntity, cboGroup, _
                                                                               Nothing, Text, _
-                                                                              True, intReportType, blnPercentage, chkGroupResult.Checked, 0, True)
+                                                                              chkGroupResult.Checked, cboLevel, chkRemoveZero, True, intReportType, blnPercentage, 0)
 
             ' An empty first table means no chart window opens and no message is shown.
             If dtsRptData.Tables(0).Rows.Count > 0 Then
@@ -149,7 +149,7 @@ Public Class Rpt_Ratio_NetWorkingCapital
             pf_TransactionType()
             pf_Percentage()
             Call pclsTrialBalance.gf_ProcessReportRatio(Nothing, objReport, cboFromPeriod, _
-                                                        cboToPeriod, cboEntity, cboGroup, Nothing, Text, False, intReportType, blnPercentage, chkGroupResult.Checked, 0, True)
+                                                        cboToPeriod, cboEntity, cboGroup, Nothing, Text, chkGroupResult.Checked, cboLevel, chkRemoveZero, False, intReportType, blnPercentage, 0)
         Catch ex As Exception
         Finally
             Cursor() = Cursors.Default

@@ -1,4 +1,23 @@
 Public Class bsChart
+    Private _ChartControl As System.Windows.Forms.DataVisualization.Charting.Chart
+
+    ''' <summary>
+    ''' The framework chart, for callers that build areas, series and legends by name. It is made
+    ''' on first use and takes Chart1's place on the form; Export and Print then act on it.
+    ''' </summary>
+    Public ReadOnly Property ChartControl() As System.Windows.Forms.DataVisualization.Charting.Chart
+        Get
+            If _ChartControl Is Nothing Then
+                _ChartControl = New System.Windows.Forms.DataVisualization.Charting.Chart
+                _ChartControl.Bounds = Chart1.Bounds
+                _ChartControl.Anchor = Chart1.Anchor
+                Chart1.Visible = False
+                bpnlBsForm.Controls.Add(_ChartControl)
+            End If
+            Return _ChartControl
+        End Get
+    End Property
+
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         Me.Close()
     End Sub
@@ -14,14 +33,22 @@ Public Class bsChart
             oSaveFile.RestoreDirectory = True
 
             If oSaveFile.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Chart1.Export(ChartFX.WinForms.FileFormat.Bitmap, oSaveFile.FileName)
+                If _ChartControl IsNot Nothing Then
+                    _ChartControl.SaveImage(oSaveFile.FileName, System.Windows.Forms.DataVisualization.Charting.ChartImageFormat.Bmp)
+                Else
+                    Chart1.Export(ChartFX.WinForms.FileFormat.Bitmap, oSaveFile.FileName)
+                End If
             End If
 
         Catch ex As Exception
         End Try
     End Sub
     Private Sub tlbBsForm_ToolBarbtnPrint_Click() Handles tlbBsForm.ToolBarbtnPrint_Click
-        Chart1.Printer.PrintPreview()
+        If _ChartControl IsNot Nothing Then
+            _ChartControl.Printing.PrintPreview()
+        Else
+            Chart1.Printer.PrintPreview()
+        End If
     End Sub
 
     Private Sub bsChart_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
