@@ -323,7 +323,7 @@ Partial Public Class W_NTA_TemplateSetup
                                         ' The grid's init and layout and the form's layout are
                                         ' suspended, and the form is disabled, so the paste is not
                                         ' redrawn row by row and the user cannot edit mid-paste.
-                                        Me.dgFormula.BeginInit()
+                                        CType(Me.dgFormula, System.ComponentModel.ISupportInitialize).BeginInit()
                                         Me.dgFormula.SuspendLayout()
                                         Me.SuspendLayout()
                                         Me.Enabled = False
@@ -349,7 +349,7 @@ Partial Public Class W_NTA_TemplateSetup
                                                 pgPasteAllColumn()
                                             End If
                                         End If
-                                        Me.dgFormula.EndInit()
+                                        CType(Me.dgFormula, System.ComponentModel.ISupportInitialize).EndInit()
                                         Me.dgFormula.ResumeLayout(False)
                                         Me.ResumeLayout(False)
                                         Me.Enabled = True
@@ -426,7 +426,7 @@ Partial Public Class W_NTA_TemplateSetup
 
     ''' <summary>
     ''' The staging grid is created once and then reused. Later calls only clear its rows and
-    ''' columns.
+    ''' columns. It holds no new-row placeholder, so its last row is the last copied one.
     ''' </summary>
     Private Sub pgInitializeContextMenuDGVMain()
         Try
@@ -434,7 +434,7 @@ Partial Public Class W_NTA_TemplateSetup
                 dgContextMenu.Rows.Clear()
                 dgContextMenu.Columns.Clear()
             Else
-                dgContextMenu = New DataGridView
+                dgContextMenu = New DataGridView With {.AllowUserToAddRows = False}
             End If
         Catch ex As Exception
 

@@ -455,4 +455,64 @@ ExitFunction:
     End Function
 #End Region
 
+    ''' <summary>
+    ''' Recreates dtblExtra empty with the Extra columns the template grid keeps per cell, all as
+    ''' text like the NTFS twin's Extra table.
+    ''' </summary>
+    Public Overloads Function gf_IntializeForm(ByRef dtblExtra As DataTable) As Boolean
+        Try
+            dtblExtra = New DataTable
+            With dtblExtra
+                .TableName = "Extra"
+                For Each sColumn As String In New String() {"ColumnCode", "RowCode", "ExtraType", "RowIndex", "FromRange", "FromCOACode", _
+                                                             "ToRange", "ToCOACode", "ForwardOption", "Formula", "UserInputSetting", "Nature", _
+                                                             "FormulaOption", "ValidatedZero", "Fin_TransactionHeaderCode", "CFNature", _
+                                                             "Fin_TransferSubCatCode", "CFTransferSubCatNature"}
+                    .Columns.Add(sColumn, GetType(System.String))
+                Next
+            End With
+            gf_IntializeForm = True
+        Catch ex As Exception
+            gf_IntializeForm = False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Recreates dtblRowOption empty with the row code and its visible option.
+    ''' </summary>
+    Public Function gf_IntializeRowOptionTable(ByRef dtblRowOption As DataTable) As Boolean
+        Try
+            dtblRowOption = New DataTable
+            With dtblRowOption
+                .TableName = "RowOption"
+                .Columns.Add("RowCode", GetType(System.String))
+                .Columns.Add("VisibleTag", GetType(System.String))
+            End With
+            gf_IntializeRowOptionTable = True
+        Catch ex As Exception
+            gf_IntializeRowOptionTable = False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' A row may be removed only when no formula of another row refers to it. A reference is a
+    ''' column letter run followed by the row number, e.g. "G7" or "G5:G7" for row 7.
+    ''' </summary>
+    Public Overloads Function gf_Validate(ByRef dtblExtra As DataTable, ByVal sRowCode As String) As Boolean
+        gf_Validate = True
+        Try
+            Dim drFormula() As DataRow = dtblExtra.Select("ExtraType = 'Formula' AND RowCode <> '" & Replace(sRowCode, "'", "''") & "'")
+            For i As Integer = 0 To drFormula.Length - 1
+                For Each mRef As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(CStr(drFormula(i).Item("Formula")).ToUpper, "[A-Z]+([0-9]+)")
+                    If mRef.Groups(1).Value = sRowCode Then
+                        MsgBox("Row " & sRowCode & " is used in the formula of row " & drFormula(i).Item("RowCode") & " and cannot be removed.", MsgBoxStyle.Exclamation)
+                        Return False
+                    End If
+                Next
+            Next
+        Catch ex As Exception
+            gf_Validate = False
+        End Try
+    End Function
+
 End Class

@@ -1,0 +1,44 @@
+Imports System.Reflection
+
+''' <summary>
+''' The notes-to-account template grid copies a row, with its cell setup, and pastes it over a
+''' row below the six setup rows.
+''' </summary>
+Public Class NTATemplateSetupTests
+
+    Private Shared Function Run(ByVal frm As Form, ByVal sName As String, ByVal ParamArray args() As Object) As Object
+        Return frm.GetType().GetMethod(sName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
+    End Function
+
+    <Fact>
+    Public Sub CopiedRowIsPastedWithItsExtraSetupUnderTheTargetRowCode()
+        Dim asm As Assembly = Assembly.LoadFrom(GetType(TortaLio.W_NTA_TemplateSetup).Assembly.Location)
+        Using frm As Form = CType(asm.CreateInstance("TortaLio.W_NTA_TemplateSetup"), Form)
+            Run(frm, "W_NTA_TemplateSetup_Load", Nothing, EventArgs.Empty)
+            Dim dg As DrateTix.FMerge_DataGridViewEntry = CType(frm.Controls.Find("dgFormula", True)(0), DrateTix.FMerge_DataGridViewEntry)
+            dg.Columns.Add("No", "No")
+            dg.Columns.Add(New DrateTix.FMerge_DataGridViewEntry.DataGridViewDisableButtonColumn() With {.Name = "Edit"})
+            dg.Columns.Add("B", "B")
+            dg.Rows.Add(8)
+            dg.Rows(6).Cells("B").Value = "=SUM(B1:B2)"
+
+            Dim dtblExtra As DataTable = CType(frm.GetType().GetField("dtblExtra", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), DataTable)
+            Dim dr As DataRow = dtblExtra.NewRow
+            dr("ColumnCode") = "B" : dr("RowCode") = "7" : dr("ExtraType") = "Formula" : dr("Formula") = "=SUM(B1:B2)"
+            dtblExtra.Rows.Add(dr)
+
+            dg.CurrentCell = dg.Rows(6).Cells("B")
+            Run(frm, "pgInitializeContextMenuDGV")
+            Assert.True(CBool(Run(frm, "pgCopyRow")))
+            dg.CurrentCell = dg.Rows(7).Cells("B")
+            Assert.True(CBool(Run(frm, "pgPasteRowCheck")))
+            Run(frm, "pgPasteRow")
+
+            Assert.Equal("=SUM(B1:B2)", dg.Rows(7).Cells("B").Value)
+            Assert.Equal(8, CInt(dg.Rows(7).Cells("No").Value))
+            Assert.Equal(1, dtblExtra.Select("RowCode = '8' AND ColumnCode = 'B'").Length)
+            Assert.Equal(1, dtblExtra.Select("RowCode = '7'").Length)
+        End Using
+    End Sub
+
+End Class
