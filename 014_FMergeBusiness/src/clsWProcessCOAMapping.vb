@@ -141,4 +141,42 @@ Partial Public Class clsWProcessCOA
         End Try
     End Function
 
+    ''' <summary>
+    ''' The import wizard's steps over the batch import's members: the COA sheet is read into the
+    ''' work table and imported; a read that fails shows its message and clears the work tables as
+    ''' the batch import does.
+    ''' </summary>
+    Public Function gf_ImportChartOfAccount(ByRef txtLocation As FMerge_TextBox, ByRef cboSubGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
+                                            ByRef ProgressBar As ProgressBar, ByRef blnBatch As Boolean) As Boolean
+        Dim lExcelDataset As DataSet = Nothing, sErrorMsg As String = ""
+        If gf_NewBatchGetChartOfAccount(txtLocation, cboSubGroup, cboEntity, ProgressBar, lExcelDataset, sErrorMsg, blnBatch) Then
+            Return gf_NewBatchImportChartOfAccount(cboSubGroup, cboEntity, lExcelDataset)
+        End If
+        If sErrorMsg <> "" Then gclsError.gf_ErrorHandler(sErrorMsg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
+        gf_DropTable()
+        gf_DeleteMTableSequence()
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Maps the imported accounts and their level four codes with the batch procedures and shows
+    ''' the result; accounts left unmapped stay in the grid for the user (the batch import refuses
+    ''' them instead). The match-level buttons and the progress bar are not read by the procedures.
+    ''' </summary>
+    Public Function gf_ChartOfAccountMapping(ByRef dgvCOAMapResult As FMerge_DataGridViewEntry, ByRef cboSubGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
+                                             ByRef chkAll As CheckBox, ByRef rbtnHigh As RadioButton, ByRef rbtnMedium As RadioButton, ByRef rbtnLow As RadioButton, _
+                                             ByRef ProgressBar As ProgressBar) As Boolean
+        Return gf_NewBatchChartOfAccountMapping(cboSubGroup, cboEntity) AndAlso gf_NewBatchUpdateLevelFourMapResultDetail(cboSubGroup, cboEntity) _
+            AndAlso gf_InitializeMapResult(dgvCOAMapResult, cboSubGroup, cboEntity, chkAll)
+    End Function
+
+    ''' <summary>
+    ''' Saves the mapping grid as the mapping screen saves it, then re-imports the trial balance
+    ''' with the two rates.
+    ''' </summary>
+    Public Function gf_UpdateMapResult(ByRef dgvCOAMapResult As FMerge_DataGridViewEntry, ByRef cboSubGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
+                                       ByRef txtCurRate As FMerge_NumberBox, ByRef txtPLCurRate As FMerge_NumberBox, ByRef ProgressBar As ProgressBar, ByRef sType As String) As Boolean
+        Return New clsTrxCOAMap().gf_SaveRecord(cboSubGroup, cboEntity, dgvCOAMapResult, "W_ProcessCOA") AndAlso gf_ReImportTB(cboSubGroup, cboEntity, txtCurRate, txtPLCurRate)
+    End Function
+
 End Class

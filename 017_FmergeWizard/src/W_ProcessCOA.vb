@@ -24,7 +24,7 @@ Partial Public Class W_ProcessCOA
     ''' This drops the full-text index created during the import step. It runs on every close,
     ''' including when the wizard never reached the import.
     ''' </summary>
-    Private Sub W_ProcessCOA_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub W_ProcessCOA_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         pclsWProcessCOA.gf_DropFullTextIndex()
         Thread.Sleep(500)
     End Sub
@@ -33,7 +33,7 @@ Partial Public Class W_ProcessCOA
     ''' The COA location defaults to the application folder. FilterIndex 1 selects the .xls filter
     ''' first.
     ''' </summary>
-    Private Sub W_ProcessTB_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub W_ProcessTB_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         txtCOALocation.Text = Application.StartupPath
         OpenFileDialog.InitialDirectory = Application.StartupPath
         OpenFileDialog.Filter = "Microsoft Excel Files 1997-2003 (*.xls)|*.xls|Microsoft Excel Files 2007 (*.xlsx)|*.xlsx"
@@ -54,11 +54,11 @@ Partial Public Class W_ProcessCOA
     ''' <summary>
     ''' The group lookup uses the same column layout as the entity lookup.
     ''' </summary>
-    Private Sub cboGroup_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboGroup_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboGroup.DataCompleteBinding
         cboEntityDataBinding(cboGroup)
     End Sub
 
-    Private Sub cboEntity_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboEntity_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboEntity.DataCompleteBinding
         cboEntityDataBinding(cboEntity)
     End Sub
 
@@ -75,24 +75,24 @@ Partial Public Class W_ProcessCOA
         End With
     End Sub
 
-    Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboEntity.Validating
         ' Both rate sets are filled from the same selected entity. They are refreshed every time
         ' the entity lookup is validated.
         gf_RetrieveCurrency(cboEntity, txtCurRate, txtCurCode, txtCurDesc)
         gf_RetrieveCurrency(cboEntity, txtPLCurRate, txtPLCurCode, txtPLCurDesc)
     End Sub
 
-    Private Sub rbtnEntity_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rbtnEntity_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbtnEntity.CheckedChanged
         SelectEntitySetting()
     End Sub
 
-    Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         If OpenFileDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
             txtCOALocation.Text = OpenFileDialog.FileName
         End If
     End Sub
 
-    Private Sub WizardNextButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub WizardNextButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnNext.Click, btnNextImport.Click, btnFormulaMap.Click, btnNextImportStep1.Click, btnFinished.Click
 
         ' One handler serves several buttons and branches on the late-bound control Name. A button
         ' whose Name doesn't match one of these strings exactly does nothing when clicked.
@@ -147,7 +147,7 @@ Partial Public Class W_ProcessCOA
                     ' file. The formula grid is filled only after an import succeeds.
                     If pclsWProcessCOA.gf_ImportChartOfAccount(txtCOALocation, cboGroup, cboEntity, ProgressBarCOA, False) Then
                         '2. Formula Map Initialize
-                        pclsWProcessCOA.gf_ChartofAccountFormulaInitialize(dgvMapFormula, cboGroup, cboEntity)
+                        pclsMappingFormula.gf_ChartofAccountFormulaInitialize(dgvMapFormula, IsDBStrNull(cboGroup.Text("Fin_Entity_Main_Code")), IsDBStrNull(cboEntity.Text("Fin_Entity_Main_Code")))
                         Me.Enabled = True
                         WizardInvisible()
                         With grpMapFormula
@@ -178,7 +178,7 @@ Partial Public Class W_ProcessCOA
 
                 '1. Formula Validation
                 If pclsWProcessCOA.gf_Validate(ErrorProvider, cboEntity, cboGroup, txtCOALocation, "Formula", dgvMapFormula, txtCurRate) = True Then
-                    If pclsWProcessCOA.gf_ChartOfAccountFormulaInsert(dgvMapFormula, cboGroup, cboEntity) = True Then
+                    If pclsMappingFormula.gf_ChartOfAccountFormulaInsert(dgvMapFormula, IsDBStrNull(cboGroup.Text("Fin_Entity_Main_Code")), IsDBStrNull(cboEntity.Text("Fin_Entity_Main_Code"))) = True Then
                         '2. Map the chart of account
                         WizardInvisible()
                         With grbMapProgress
@@ -239,7 +239,7 @@ Partial Public Class W_ProcessCOA
         End Select
     End Sub
 
-    Private Sub WizardBackButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub WizardBackButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click, btnImportBack.Click, btnCOAMapBack.Click
         Select Case sender.name
             Case "btnCancel"
                 Me.Close()
@@ -282,10 +282,10 @@ Partial Public Class W_ProcessCOA
     ''' Column 0 is never edited, and neither is the grid when nothing is selected. Other columns
     ''' get a lookup built for that column from the group and entity codes.
     ''' </summary>
-    Private Sub dgvMapFormula_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub dgvMapFormula_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvMapFormula.CellBeginEdit
         If dgvMapFormula.SelectedCells.Count > 0 Then
             If dgvMapFormula.SelectedCells(0).ColumnIndex > 0 Then
-                pclsWProcessCOA.gf_DatagridLookupColumn(dgvMapFormula, dgvMapFormula.SelectedCells(0).ColumnIndex, IsDBStrNull(cboGroup.Text("Fin_Entity_Main_Code")), IsDBStrNull(cboEntity.Text("Fin_Entity_Main_Code")))
+                pclsMappingFormula.gf_DatagridLookupColumn(dgvMapFormula, dgvMapFormula.SelectedCells(0).ColumnIndex, IsDBStrNull(cboGroup.Text("Fin_Entity_Main_Code")), IsDBStrNull(cboEntity.Text("Fin_Entity_Main_Code")))
             Else
                 e.Cancel = True
             End If
@@ -298,7 +298,7 @@ Partial Public Class W_ProcessCOA
     ''' The row is taken from the selected cell, not from e. Cells 0, 2 and 4 that read as empty are
     ''' set to an empty string before the code lookup runs.
     ''' </summary>
-    Private Sub dgvMapFormula_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvMapFormula_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMapFormula.CellEndEdit
         If dgvMapFormula.SelectedCells.Count > 0 Then
             dgvMapFormula.SelectedCells(0).ErrorText = ""
             If IsDBStrNull(dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(0).Value) = "" Then
@@ -310,7 +310,7 @@ Partial Public Class W_ProcessCOA
             If IsDBStrNull(dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(4).Value) = "" Then
                 dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(4).Value = ""
             End If
-            pclsWProcessCOA.gf_GetCode_MappingFormula(dgvMapFormula, dgvMapFormula.SelectedCells(0).RowIndex, dgvMapFormula.SelectedCells(0).ColumnIndex)
+            pclsMappingFormula.gf_GetCode_MappingFormula(dgvMapFormula, dgvMapFormula.SelectedCells(0).RowIndex, dgvMapFormula.SelectedCells(0).ColumnIndex)
         End If
     End Sub
 
@@ -318,22 +318,22 @@ Partial Public Class W_ProcessCOA
     ''' Leaving a cell runs the same code lookup as finishing an edit. This way a cell the user only
     ''' tabs through is still resolved.
     ''' </summary>
-    Private Sub dgvMapFormula_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvMapFormula_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMapFormula.CellLeave
         dgvMapFormula_CellEndEdit(sender, e)
     End Sub
 
     ''' <summary>
     ''' The lookup is keyed on the group code and on cells 5 and 2 of the selected row.
     ''' </summary>
-    Private Sub dgvMapResult_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub dgvMapResult_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvMapResult.CellBeginEdit
         pclsWProcessCOA.gf_MapResultDatagridLookupColumn(dgvMapResult, dgvMapResult.SelectedCells(0).ColumnIndex, IsDBStrNull(cboGroup.Text("Fin_Entity_Main_Code")), IsDBStrNull(dgvMapResult.Rows(dgvMapResult.SelectedCells(0).RowIndex).Cells(5).Value), IsDBStrNull(dgvMapResult.Rows(dgvMapResult.SelectedCells(0).RowIndex).Cells(2).Value))
     End Sub
 
-    Private Sub dgvMapResult_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvMapResult_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMapResult.CellLeave
         dgvMapResult_CellEndEdit(sender, e)
     End Sub
 
-    Private Sub dgvMapResult_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvMapResult_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMapResult.CellClick
         Dim strEntity As String
         Dim Coa As String
         Dim BizSeg As String
@@ -368,8 +368,7 @@ Partial Public Class W_ProcessCOA
             Case 7
                 If pclsWProcessOBTB.gf_CheckUnClassifiedUnallocated("BusinessSegment", dgvMapResult.CurrentRow.Cells(3).Value) = False Then
                     If VerifyLevelFourCOA() = True Then
-                        Dim objForm As New Trx_COAMap_Details_Industries(Coa, strEntity, BizSeg)
-                        objForm.ShowDialog()
+                        ShowCOAMapDetails("Trx_COAMap_Details_Industries", Coa, strEntity, BizSeg, cboEntity.Text.Trim(), dgvMapResult.CurrentRow.Cells(1).Value)
                     End If
                 Else
                     pclsError.gf_ErrorHandler(strErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
@@ -378,8 +377,7 @@ Partial Public Class W_ProcessCOA
             Case 8
                 If pclsWProcessOBTB.gf_CheckUnClassifiedUnallocated("CustomerLocation", dgvMapResult.CurrentRow.Cells(3).Value) = False Then
                     If VerifyLevelFourCOA() = True Then
-                        Dim objForm As New Trx_COAMap_Details_Country_Customer(Coa, strEntity, BizSeg)
-                        objForm.ShowDialog()
+                        ShowCOAMapDetails("Trx_COAMap_Details_Country_Customer", Coa, strEntity, BizSeg, cboEntity.Text.Trim(), dgvMapResult.CurrentRow.Cells(1).Value)
                     End If
                 Else
                     pclsError.gf_ErrorHandler(strErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
@@ -388,8 +386,7 @@ Partial Public Class W_ProcessCOA
             Case 9
                 If pclsWProcessOBTB.gf_CheckUnClassifiedUnallocated("CustomerAssets", dgvMapResult.CurrentRow.Cells(3).Value) = False Then
                     If VerifyLevelFourCOA() = True Then
-                        Dim objForm As New Trx_COAMap_Details_Country_Assets(Coa, strEntity, BizSeg)
-                        objForm.ShowDialog()
+                        ShowCOAMapDetails("Trx_COAMap_Details_Country_Assets", Coa, strEntity, BizSeg, cboEntity.Text.Trim(), dgvMapResult.CurrentRow.Cells(1).Value)
                     End If
                 Else
                     pclsError.gf_ErrorHandler(strErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
@@ -397,7 +394,7 @@ Partial Public Class W_ProcessCOA
         End Select
     End Sub
 
-    Private Sub dgvMapResult_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvMapResult_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMapResult.CellEndEdit
         If dgvMapResult.SelectedCells.Count > 0 Then
             If IsDBStrNull(dgvMapResult.Rows(dgvMapResult.SelectedCells(0).RowIndex).Cells(0).Value) = "" Then
                 dgvMapResult.Rows(dgvMapResult.SelectedCells(0).RowIndex).Cells(0).Value = ""
@@ -410,7 +407,7 @@ Partial Public Class W_ProcessCOA
     ''' The grid is hidden while gf_InitializeMapResult refills it from chkShowAll, then shown
     ''' again.
     ''' </summary>
-    Private Sub chkShowAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkShowAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkShowAll.Click
         dgvMapResult.Visible = False
         pclsWProcessCOA.gf_InitializeMapResult(dgvMapResult, cboGroup, cboEntity, chkShowAll)
         dgvMapResult.Visible = True
