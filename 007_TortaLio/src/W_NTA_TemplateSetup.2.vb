@@ -10,7 +10,7 @@ Partial Public Class W_NTA_TemplateSetup
     Inherits System.Windows.Forms.Form
 
 #Region "Module DGV"
-    Private Sub GridOption_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub GridOption_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles GridOption.Click
         Try
             ' The sender must be the ContextMenuStrip itself; any other sender fails the cast and
             ' falls to the outer Catch.

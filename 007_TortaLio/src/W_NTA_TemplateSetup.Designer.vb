@@ -802,6 +802,7 @@ Partial Class W_NTA_TemplateSetup
         Me.dgFormula.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.dgFormula.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.dgFormula.DataGridContextMenu = True
+        Me.dgFormula.ContextMenuStrip = Me.GridOption
         Me.dgFormula.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnEnter
         Me.dgFormula.Location = New System.Drawing.Point(4, 66)
         Me.dgFormula.Name = "dgFormula"

@@ -95,8 +95,8 @@ Partial Public Class W_NTA_TemplateSetup
     Private pclsError As New clsError
 
     ''' <summary>
-    ''' This holds a reference to a grid, not a grid of its own. Setting it neither creates nor
-    ''' disposes a control, and it is Nothing until assigned.
+    ''' The grid menu's copy grid: it holds what the menu copied until it is pasted. It is built in
+    ''' the constructor and placed on no form.
     ''' </summary>
     Private dgContextMenu As DataGridView
     ''' <summary>
@@ -134,6 +134,7 @@ Partial Public Class W_NTA_TemplateSetup
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        pgInitializeContextMenuDGVMain()
     End Sub
 
     'Form overrides dispose to clean up the component list.
