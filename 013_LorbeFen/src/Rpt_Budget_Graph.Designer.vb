@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Rpt_Budget_Graph
     Inherits Rpt_Budget
 

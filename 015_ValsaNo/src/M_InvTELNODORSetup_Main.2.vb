@@ -30,7 +30,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 
 #Region "Tab DataGridView - Tranxaction Tab"
-    Private Sub dgvTranx_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub dgvTranx_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvTranx.CellBeginEdit
         Try
             With dgvTranx
                 If .SelectedCells.Count > 0 Then
@@ -75,13 +75,13 @@ Partial Public Class M_InvTELNODORSetup_Main
         End Try
     End Sub
 
-    Private Sub dgvTranx_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvTranx_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvTranx.CellLeave
         ' Leaving a cell goes through the same path as ending an edit, so a pending change is
         ' applied even when the end-edit event does not fire.
         dgvTranx_CellEndEdit(sender, e)
     End Sub
 
-    Private Sub dgvTranx_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvTranx_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvTranx.CellValueChanged
         mblnDirty = Modified.Yes
         With dgvTranx
             If blnLoadForm = False Then
@@ -100,7 +100,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 #End Region
 #Region "Tab DataGridView - Add. Project Sales"
 
-    Private Sub dgvSales_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub dgvSales_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvSales.CellBeginEdit
         Try
             With dgvSales
                 If .SelectedCells.Count > 0 Then
@@ -135,11 +135,11 @@ Partial Public Class M_InvTELNODORSetup_Main
         End Try
     End Sub
 
-    Private Sub dgvSales_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvSales_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvSales.CellLeave
         dgvSales_CellEndEdit(sender, e)
     End Sub
 
-    Private Sub dgvSales_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvSales_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvSales.CellValueChanged
         mblnDirty = Modified.Yes
         With dgvSales
             If blnLoadForm = False Then
@@ -155,7 +155,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 #End Region
 #Region "Tab DataGridView - Additional Costs"
 
-    Private Sub dgvCost_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub dgvCost_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvCost.CellBeginEdit
         Try
             With dgvCost
                 If .SelectedCells.Count > 0 Then
@@ -190,11 +190,11 @@ Partial Public Class M_InvTELNODORSetup_Main
         End Try
     End Sub
 
-    Private Sub dgvCost_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvCost_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvCost.CellLeave
         dgvCost_CellEndEdit(sender, e)
     End Sub
 
-    Private Sub dgvCost_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvCost_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvCost.CellValueChanged
         mblnDirty = Modified.Yes
         With dgvCost
             If blnLoadForm = False Then
@@ -210,7 +210,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 #End Region
 #Region "Tab DataGridView - DTA"
 
-    Private Sub dgvDTA_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs)
+    Private Sub dgvDTA_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvDTA.CellBeginEdit
         Try
             With dgvDTA
                 If .SelectedCells.Count > 0 Then
@@ -243,11 +243,11 @@ Partial Public Class M_InvTELNODORSetup_Main
         End Try
     End Sub
 
-    Private Sub dgvDTA_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvDTA_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDTA.CellLeave
         dgvDTA_CellEndEdit(sender, e)
     End Sub
 
-    Private Sub dgvDTA_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvDTA_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDTA.CellValueChanged
         mblnDirty = Modified.Yes
         With dgvDTA
             If blnLoadForm = False Then
@@ -264,7 +264,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 #Region "DataGridView - Display Section"
 
-    Private Sub dgvDisp_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvDisp_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDisp.CellClick
         Try
             With dgvDisp
                 If .SelectedCells.Count > 0 Then

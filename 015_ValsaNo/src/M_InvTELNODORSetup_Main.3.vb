@@ -44,7 +44,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 #Region "**********Class Variables and Objects**********"
 
-    Private pclsMInvTELNODORSetup As clsMInvTELNODORSetup
+    Private pclsMInvTELNODORSetup As New clsMInvTELNODORSetup
     ''' <summary>
     ''' Holds whether the current record has unsaved changes. It is passed to the navigation prompt
     ''' and reset after each successful save.
@@ -52,7 +52,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     Private mblnDirty As clsData.Modified
 
     Private blnLoadForm As Boolean
-    Private ErrorProvider As System.Windows.Forms.ErrorProvider
+    Private ErrorProvider As New System.Windows.Forms.ErrorProvider
     Private blnTransactionSave As Boolean
 
     Private dtblTranx As DataTable
@@ -79,6 +79,10 @@ Partial Public Class M_InvTELNODORSetup_Main
     Private sFinLinkInvTELNODORSetupCode As String
 
 #End Region
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
 
 #Region "*********Toolbar Router*********"
 

@@ -233,7 +233,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
     End Sub
 
-    Private Sub btnTranxFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnTranxFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTranxLastYear.Click, btnTranxNextYear.Click, btnTranxFirstYear.Click, btnTranxPrevYear.Click
         Try
             ' A sender that is not a Button throws here and is ignored. The button's caption is
             ' what gets passed on.

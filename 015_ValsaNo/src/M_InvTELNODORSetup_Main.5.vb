@@ -227,7 +227,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 
 #Region "LINKING SETUP"
-    Private Sub chkLinkSetup_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkLinkSetup_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkLinkSetup.CheckedChanged
         ' The checkbox uses the same guard as the text boxes, so setting the checkbox during load
         ' does not mark the form modified.
         If blnLoadForm = False Then
@@ -250,20 +250,20 @@ Partial Public Class M_InvTELNODORSetup_Main
 #End Region
 
 #Region "picBoxInfo_MouseMOve"
-    Private Sub picBoxTranxInfo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub picBoxTranxInfo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles picBoxTranxInfo.MouseLeave
         ' The help panel is shown only while the mouse is over its icon.
         Me.BPanelTranx.Visible = False
     End Sub
 
-    Private Sub picBoxTranxInfo_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picBoxTranxInfo_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picBoxTranxInfo.MouseMove
         ps_pictureBox_Mouse(e, Me.BPanelTranx, Me.picBoxTranxInfo)
     End Sub
 
-    Private Sub picBoxDTAInfo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub picBoxDTAInfo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles picBoxDTAInfo.MouseLeave
         Me.BPanelDTA.Visible = False
     End Sub
 
-    Private Sub picBoxDTAInfo_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picBoxDTAInfo_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picBoxDTAInfo.MouseMove
         ps_pictureBox_Mouse(e, Me.BPanelDTA, Me.picBoxDTAInfo)
     End Sub
 #End Region

@@ -57,25 +57,25 @@ Partial Public Class M_InvTELNODORSetup_Main
         End With
     End Sub
 
-    Private Sub cboTranxYearFilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboTranxYearFilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboTranxYearFilter.TextChanged
         ' These year filter handlers have no blnLoadForm guard, so they also run when the filters
         ' are filled during loading.
         pclsMInvTELNODORSetup.gf_InsertAmortiseData(dgvTranx, cboTranxYearFilter.Text("Fin_Year_Code"))
     End Sub
 
-    Private Sub cboSalesYearFilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboSalesYearFilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboSalesYearFilter.TextChanged
         pclsMInvTELNODORSetup.gf_InsertAmortiseData(dgvSales, cboSalesYearFilter.Text("Fin_Year_Code"))
     End Sub
 
-    Private Sub cboCostYearFilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboCostYearFilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboCostYearFilter.TextChanged
         pclsMInvTELNODORSetup.gf_InsertAmortiseData(dgvCost, cboCostYearFilter.Text("Fin_Year_Code"))
     End Sub
 
-    Private Sub cboUnrealProfYearFilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboUnrealProfYearFilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboUnrealProfYearFilter.TextChanged
         pclsMInvTELNODORSetup.gf_InsertAmortiseData(dgvUnrealProf, cboUnrealProfYearFilter.Text("Fin_Year_Code"))
     End Sub
 
-    Private Sub cboDTAYearFilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboDTAYearFilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboDTAYearFilter.TextChanged
         pclsMInvTELNODORSetup.gf_InsertAmortiseData(dgvDTA, cboDTAYearFilter.Text("Fin_Year_Code"))
     End Sub
 
@@ -132,14 +132,14 @@ Partial Public Class M_InvTELNODORSetup_Main
         End With
     End Sub
 
-    Private Sub cboLinkSetup_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboLinkSetup_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboLinkSetup.DataCompleteBinding
         With cboLinkSetup.frmLookUpDGV.dgvLookUp
             'label
             .Columns("Fin_InvTELNODORSetupCode").Visible = False
         End With
     End Sub
 
-    Private Sub cboLinkSetup_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboLinkSetup_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboLinkSetup.Validated
         Dim intLoop As Integer
         If Not blnLoadForm Then
             If cboLinkSetup.Text.Trim <> "" Then

@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class M_SOPLInvtAdj
     Inherits DrateTix.bsForm
 

@@ -214,6 +214,13 @@ Partial Public Class W_CashFlow_Working
         cboTransactionDesc.Enabled = chkPost.Checked
         If chkPost.Checked Then txtAmount.Text = txtVariance.Text
     End Sub
+
+    ''' <summary>
+    ''' A new posting description clears the marks of the last check, as in the cash flow statement.
+    ''' </summary>
+    Private Sub cboTransactionDesc_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboTransactionDesc.TextChanged
+        ErrorProvider.Clear()
+    End Sub
 #End Region
 
 #Region " Wizard pages "
@@ -585,8 +592,29 @@ Partial Public Class W_CashFlow_Working
         ps_ComputeTotals(dgMIAcqDisp)
     End Sub
 
+    ''' <summary>
+    ''' The Update button of a line fetches that line's amount again, as Update all does for every line.
+    ''' </summary>
+    Private Sub dgMIAcqDisp_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgMIAcqDisp.CellClick
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse Not TypeOf dgMIAcqDisp.Columns(e.ColumnIndex) Is DataGridViewButtonColumn Then Exit Sub
+        With dgMIAcqDisp.Rows(e.RowIndex)
+            If IsDBStrNull(.Cells("Code").Tag) <> "" Then .Cells("Amount").Value = clsExtended.FormatNumber(pclsCashFlowStatement.gf_MIAcqDispAmount(.Cells("Code").Tag, cboPeriod, cboGroup, cboEntity, cboSubCategory), False)
+        End With
+        ps_ComputeTotals(dgMIAcqDisp)
+    End Sub
+
     Private Sub btnAdjustedForexManual_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAdjustedForexManual.Click
         pclsWCashFlowWorking.gs_RetrieveCFManualAmt(cboPeriod, cboSubCategory, cboGroup, cboEntity, txtAdjustedForexManual)
+    End Sub
+
+    ''' <summary>
+    ''' The forex total adds the seven forex differences, as the reconciliation export does; the
+    ''' manual adjustment is typed or fetched with its button.
+    ''' </summary>
+    Private Sub txtForex_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTBForex.TextChanged, txtCashFlowForex.TextChanged, txtCashFlowSubGroupForex.TextChanged, _
+            txtNonCashWeightedAverage.TextChanged, txtAdjustedForex.TextChanged, txtAdjustedEquityForex.TextChanged, txtAdjustedForexManual.TextChanged
+        txtForexTotal.Text = clsExtended.FormatNumber(IsDBNumberNull(txtTBForex.Text) + IsDBNumberNull(txtCashFlowForex.Text) + IsDBNumberNull(txtCashFlowSubGroupForex.Text) + IsDBNumberNull(txtNonCashWeightedAverage.Text) + _
+                                                      IsDBNumberNull(txtAdjustedForex.Text) + IsDBNumberNull(txtAdjustedEquityForex.Text) + IsDBNumberNull(txtAdjustedForexManual.Text), False)
     End Sub
 
     Private Sub btnSubCatDetail_Click(ByVal sender As Object) Handles btnSubCatDetail.Click, btnSubCatDetailBF.Click

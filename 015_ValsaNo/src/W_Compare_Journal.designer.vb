@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class W_Compare_Journal
     Inherits System.Windows.Forms.Form
 

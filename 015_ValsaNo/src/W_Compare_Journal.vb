@@ -11,8 +11,8 @@ Partial Public Class W_Compare_Journal
     Friend WithEvents numClosingRate As DrateTix.FMerge_NumberBox
 
 #Region "Private variables"
-    Private pclsWCompareJournal As clsWCompareJournal
-    Private pclsTrxCompareTool As clsTrxCompareTool
+    Private pclsWCompareJournal As New clsWCompareJournal
+    Private pclsTrxCompareTool As New clsTrxCompareTool
     Private bCellIsChange As Boolean
     Private bIsLoadForm As Boolean
     Private blnRetrievePage3Data As Boolean
@@ -24,7 +24,7 @@ Partial Public Class W_Compare_Journal
     ''' Runs on both end-edit and cell-leave, so each branch does its work only while bCellIsChange
     ''' is set and then clears it. This way a change is processed once.
     ''' </summary>
-    Private Sub dgResultJournal_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgResultJournal_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgResultJournal.CellEndEdit
         With dgResultJournal
             Dim dblLocalAmt As Double
             Dim dsCOA As DataSet
@@ -114,11 +114,11 @@ Partial Public Class W_Compare_Journal
         End With
     End Sub
 
-    Private Sub dgResultJournal_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgResultJournal_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgResultJournal.CellLeave
         dgResultJournal_CellEndEdit(sender, e)
     End Sub
 
-    Private Sub dgResultJournal_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgResultJournal_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgResultJournal.CellValueChanged
         With dgResultJournal
             ' While the form loads, filled-in values must not count as user edits.
             If bIsLoadForm = False Then
