@@ -46,7 +46,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         End Try
     End Sub
 
-    Private Sub dgvTranx_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvTranx_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvTranx.CellEndEdit
         Try
             With dgvTranx
                 If .SelectedCells.Count > 0 Then
@@ -115,7 +115,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         End Try
     End Sub
 
-    Private Sub dgvSales_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvSales_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvSales.CellEndEdit
         Try
             With dgvSales
                 If .SelectedCells.Count > 0 Then
@@ -170,7 +170,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         End Try
     End Sub
 
-    Private Sub dgvCost_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvCost_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvCost.CellEndEdit
         Try
             With dgvCost
                 If .SelectedCells.Count > 0 Then
@@ -225,7 +225,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         End Try
     End Sub
 
-    Private Sub dgvDTA_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvDTA_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDTA.CellEndEdit
         Try
             With dgvDTA
                 If .SelectedCells.Count > 0 Then

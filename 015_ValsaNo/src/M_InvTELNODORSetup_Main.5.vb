@@ -19,7 +19,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 #Region "COMMAND BUTTON"
 #Region "btnSalesFilterYear_Click"
-    Private Sub btnSalesFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSalesFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSalesLastYear.Click, btnSalesNextYear.Click, btnSalesFirstYear.Click, btnSalesPrevYear.Click
         Try
             Dim objbtn As Button = CType(sender, Button)
             ' The button caption is passed as the paging direction, so the captions of the year
@@ -34,7 +34,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 #End Region
 #Region "btnCostFilterYear_Click"
-    Private Sub btnCostFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCostFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCostLastYear.Click, btnCostNextYear.Click, btnCostFirstYear.Click, btnCostPrevYear.Click
         Try
             Dim objbtn As Button = CType(sender, Button)
             pclsMInvTELNODORSetup.gf_NextPrevHandler(objbtn.Text, cboCostYearFilter, dgvCost)
@@ -46,7 +46,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 #End Region
 #Region "btnUnrealProfFilterYear_Click"
-    Private Sub btnUnrealProfFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnUnrealProfFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUnrealProfLastYear.Click, btnUnrealProfNextYear.Click, btnUnrealProfFirstYear.Click, btnUnrealProfPrevYear.Click
         Try
             Dim objbtn As Button = CType(sender, Button)
             pclsMInvTELNODORSetup.gf_NextPrevHandler(objbtn.Text, cboUnrealProfYearFilter, dgvUnrealProf)
@@ -58,7 +58,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 #End Region
 #Region "btnDTAFilterYear_Click"
-    Private Sub btnDTAFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDTAFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDTALastYear.Click, btnDTANextYear.Click, btnDTAFirstYear.Click, btnDTAPrevYear.Click
         Try
             Dim objbtn As Button = CType(sender, Button)
             pclsMInvTELNODORSetup.gf_NextPrevHandler(objbtn.Text, cboDTAYearFilter, dgvDTA)
@@ -68,7 +68,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 #End Region
 #Region "btnDispFilterYear_Click"
-    Private Sub btnDispFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDispFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDispLastYear.Click, btnDispNextYear.Click, btnDispFirstYear.Click, btnDispPrevYear.Click
         Try
             Dim objbtn As Button = CType(sender, Button)
             pclsMInvTELNODORSetup.gf_NextPrevHandler(objbtn.Text, cboDispYearFilter, dgvDisp)

@@ -16,7 +16,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         End With
     End Sub
 
-    Private Sub cboPeriod_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboPeriod_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboPeriod.DataCompleteBinding
         With cboPeriod.frmLookUpDGV.dgvLookUp
             'label
             .Columns("Fin_Period_Code").Visible = False
@@ -79,7 +79,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         pclsMInvTELNODORSetup.gf_InsertAmortiseData(dgvDTA, cboDTAYearFilter.Text("Fin_Year_Code"))
     End Sub
 
-    Private Sub cboDispYearFilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboDispYearFilter_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboDispYearFilter.TextChanged
         pclsMInvTELNODORSetup.gf_InsertAmortiseData(dgvDisp, cboDispYearFilter.Text("Fin_Year_Code"))
     End Sub
 
@@ -97,7 +97,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         End With
     End Sub
 
-    Private Sub cboTaxRateCategory_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboTaxRateCategory_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboTaxRateCategory.DataCompleteBinding
         With cboTaxRateCategory.frmLookUpDGV.dgvLookUp
             'label
             .Columns("Fin_TaxRateCode").Visible = False
@@ -119,7 +119,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 
     ''Get investing co
-    Private Sub cboInvestingCo_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboInvestingCo_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboInvestingCo.DataCompleteBinding
         cboInvestingCoDetailDataBinding(cboInvestingCo)
     End Sub
 

@@ -1,0 +1,70 @@
+Imports DrateTix
+
+''' <summary>
+''' Screens whose constructors build their controls, and the handlers joined on them.
+''' </summary>
+Public Class ScreenConstructorTests
+
+    Private Shared Function Find(ByVal frm As Form, ByVal sName As String) As Control
+        Return frm.Controls.Find(sName, True)(0)
+    End Function
+
+    ''' <summary>
+    ''' A changed amount is taken up when the cell is left: local amount = TB amount × rate, rounded.
+    ''' </summary>
+    <Fact>
+    Public Sub CompareJournalComputesLocalAmountWhenTheAmountCellIsLeft()
+        Using frm As New ValsaNo.W_Compare_Journal
+            Dim dg As FMerge_DataGridViewEntry = Find(frm, "dgResultJournal")
+            Call New ValsaNo.clsWCompareJournal().gf_IntializeForm(dg)
+            dg.Rows.Add()
+            dg.Rows(0).Cells("Rate").Value = "3"
+            dg.CurrentCell = dg.Rows(0).Cells("TBAmt")
+            dg.Rows(0).Cells("TBAmt").Value = "1000"
+            dg.CurrentCell = dg.Rows(0).Cells("Rate")
+            Assert.Equal("3,000", CStr(dg.Rows(0).Cells("LocalAmt").Value))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SOPLInventoryAdjustmentIsCreatedWithItsControls()
+        Using frm As New ValsaNo.M_SOPLInvtAdj
+            Assert.IsType(Of FMerge_LookUp)(Find(frm, "cboOpenInv"))
+            Assert.IsType(Of FMerge_LookUp)(Find(frm, "cboCloseInv"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Ticking the link box opens the link setup lookup.
+    ''' </summary>
+    <Fact>
+    Public Sub TELNODORSetupOpensTheLinkLookupWhenLinkIsTicked()
+        Using frm As New ValsaNo.M_InvTELNODORSetup_Main
+            Dim cboLinkSetup As Control = Find(frm, "cboLinkSetup")
+            cboLinkSetup.Enabled = False
+            CType(Find(frm, "chkLinkSetup"), CheckBox).Checked = True
+            Assert.True(cboLinkSetup.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TELNODORAssociateSetupIsCreatedWithTheMainControls()
+        Using frm As New ValsaNo.M_InvTELNODORSetup_Asso
+            Assert.Equal("Adv Interco Tranx Setup - TELNODOR (Associate)", frm.dgvSummary.DGVTitle)
+            Assert.IsType(Of FMerge_DataGridViewEntry)(Find(frm, "dgvTranx"))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The forex total follows the manual adjustment as well as the retrieved differences.
+    ''' </summary>
+    <Fact>
+    Public Sub CashFlowWorkingForexTotalAddsTheManualAdjustment()
+        Using frm As New ValsaNo.W_CashFlow_Working
+            Find(frm, "txtTBForex").Text = "100"
+            Find(frm, "txtAdjustedForexManual").Text = "1,500"
+            Assert.Equal("1,600", Find(frm, "txtForexTotal").Text)
+        End Using
+    End Sub
+
+End Class
