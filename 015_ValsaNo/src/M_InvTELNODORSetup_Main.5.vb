@@ -19,7 +19,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 #Region "COMMAND BUTTON"
 #Region "btnSalesFilterYear_Click"
-    Private Sub btnSalesFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSalesFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSalesLastYear.Click, btnSalesNextYear.Click, btnSalesFirstYear.Click, btnSalesPrevYear.Click
         Try
             Dim objbtn As Button = CType(sender, Button)
             ' The button caption is passed as the paging direction, so the captions of the year
@@ -34,7 +34,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 #End Region
 #Region "btnCostFilterYear_Click"
-    Private Sub btnCostFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCostFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCostLastYear.Click, btnCostNextYear.Click, btnCostFirstYear.Click, btnCostPrevYear.Click
         Try
             Dim objbtn As Button = CType(sender, Button)
             pclsMInvTELNODORSetup.gf_NextPrevHandler(objbtn.Text, cboCostYearFilter, dgvCost)
@@ -46,7 +46,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 #End Region
 #Region "btnUnrealProfFilterYear_Click"
-    Private Sub btnUnrealProfFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnUnrealProfFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUnrealProfLastYear.Click, btnUnrealProfNextYear.Click, btnUnrealProfFirstYear.Click, btnUnrealProfPrevYear.Click
         Try
             Dim objbtn As Button = CType(sender, Button)
             pclsMInvTELNODORSetup.gf_NextPrevHandler(objbtn.Text, cboUnrealProfYearFilter, dgvUnrealProf)
@@ -58,7 +58,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 #End Region
 #Region "btnDTAFilterYear_Click"
-    Private Sub btnDTAFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDTAFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDTALastYear.Click, btnDTANextYear.Click, btnDTAFirstYear.Click, btnDTAPrevYear.Click
         Try
             Dim objbtn As Button = CType(sender, Button)
             pclsMInvTELNODORSetup.gf_NextPrevHandler(objbtn.Text, cboDTAYearFilter, dgvDTA)
@@ -68,7 +68,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 #End Region
 #Region "btnDispFilterYear_Click"
-    Private Sub btnDispFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDispFilterYear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDispLastYear.Click, btnDispNextYear.Click, btnDispFirstYear.Click, btnDispPrevYear.Click
         Try
             Dim objbtn As Button = CType(sender, Button)
             pclsMInvTELNODORSetup.gf_NextPrevHandler(objbtn.Text, cboDispYearFilter, dgvDisp)
@@ -227,7 +227,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 
 #Region "LINKING SETUP"
-    Private Sub chkLinkSetup_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkLinkSetup_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkLinkSetup.CheckedChanged
         ' The checkbox uses the same guard as the text boxes, so setting the checkbox during load
         ' does not mark the form modified.
         If blnLoadForm = False Then
@@ -250,20 +250,20 @@ Partial Public Class M_InvTELNODORSetup_Main
 #End Region
 
 #Region "picBoxInfo_MouseMOve"
-    Private Sub picBoxTranxInfo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub picBoxTranxInfo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles picBoxTranxInfo.MouseLeave
         ' The help panel is shown only while the mouse is over its icon.
         Me.BPanelTranx.Visible = False
     End Sub
 
-    Private Sub picBoxTranxInfo_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picBoxTranxInfo_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picBoxTranxInfo.MouseMove
         ps_pictureBox_Mouse(e, Me.BPanelTranx, Me.picBoxTranxInfo)
     End Sub
 
-    Private Sub picBoxDTAInfo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub picBoxDTAInfo_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles picBoxDTAInfo.MouseLeave
         Me.BPanelDTA.Visible = False
     End Sub
 
-    Private Sub picBoxDTAInfo_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub picBoxDTAInfo_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picBoxDTAInfo.MouseMove
         ps_pictureBox_Mouse(e, Me.BPanelDTA, Me.picBoxDTAInfo)
     End Sub
 #End Region
