@@ -137,11 +137,13 @@ Public Class clsBatchCashFlowSimulation
     ''' </summary>
     Private Function pf_RetrieveEntities() As DataTable
         Return gf_ExecuteStoredProcedureDataSet(CommandType.Text, _
-                    "SELECT A.Fin_Entity_Main_Code, B.Description, 1 AS Etype, A.Imediate_Holding_Company_Code FROM M_Entity_Main A WITH (NOLOCK) " & _
+                    ";WITH tblTmp(Fin_Entity_Main_Code, Description, Etype) AS (" & _
+                    "SELECT A.Fin_Entity_Main_Code, B.Description, 1 AS Etype FROM M_Entity_Main A WITH (NOLOCK) " & _
                     "INNER JOIN M_Entity_Details B WITH (NOLOCK) ON A.Fin_Entity_Main_Code = B.Fin_Entity_Main_Code " & _
-                    "WHERE A.Group_Code = @GroupCode AND B.IsGroup = 1 " & _
-                    "UNION ALL SELECT Fin_Entity_Main_Code, Description, 2 AS Etype, Imediate_Holding_Company_Code FROM M_Entity_Main WITH (NOLOCK) " & _
-                    "WHERE Group_Code = @GroupCode ORDER BY Etype, Description", _
+                    "WHERE Group_Code = @GroupCode AND IsGroup = 1 " & _
+                    "UNION ALL SELECT Fin_Entity_Main_Code, Description, 2 AS Etype FROM M_Entity_Main WITH (NOLOCK) WHERE Group_Code = @GroupCode) " & _
+                    "SELECT Fin_Entity_Main_Code, Description, Etype, (SELECT MAX(H.Imediate_Holding_Company_Code) FROM Trx_Entity_History H WITH (NOLOCK) " & _
+                    "WHERE H.Fin_Entity_Main_Code = tblTmp.Fin_Entity_Main_Code) AS Imediate_Holding_Company_Code FROM tblTmp ORDER BY Etype, Description", _
                     New SqlParameter("@GroupCode", GroupId)).Tables(0)
     End Function
 
