@@ -4,8 +4,9 @@ Partial Public Class clsImport
     Inherits clsData
 
     ''' <summary>
-    ''' Fills the restore form's defaults. Name is ByRef, so the caller's variable receives the menu
-    ''' description; if no T_Import menu row exists, it keeps whatever value it had.
+    ''' Fills the restore form's defaults and keeps the location and password boxes for gf_Validate.
+    ''' Name is ByRef, so the caller's variable receives the menu description; if no T_Import menu
+    ''' row exists, it keeps whatever value it had.
     ''' </summary>
     Public Overloads Function gf_IntializeForm(ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef txtImportPassword As DrateTix.FMerge_TextBox, ByRef chkSetPassword As CheckBox, ByRef Name As String, ByRef OpenFileDialog As OpenFileDialog) As Boolean
         'Purpose            :   Set the default values for form components.
@@ -15,6 +16,8 @@ Partial Public Class clsImport
         Dim dsTemp As DataSet
         Dim strSQl As String
 
+        ptxtImportLocation = txtImportLocation
+        pchkSetPassword = chkSetPassword
         Try
             txtImportLocation.Text = Application.StartupPath
             OpenFileDialog.InitialDirectory = Application.StartupPath & "\Export"

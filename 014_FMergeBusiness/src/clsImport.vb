@@ -25,8 +25,48 @@ Partial Public Class clsImport
 
     End Function
 
-    Public Overrides Function gf_Validate() As Boolean
+    ''' <summary>
+    ''' The restore screen's boxes, kept by gf_IntializeForm for gf_Validate.
+    ''' </summary>
+    Private ptxtImportLocation As DrateTix.FMerge_TextBox
+    Private pchkSetPassword As CheckBox
 
+    ''' <summary>
+    ''' Checks that the chosen file is a company backup in the form clsExport writes: the XML of a
+    ''' DataSet, packed to .bz unless exported without compression, holding the company's
+    ''' M_GroupProfile row whose GroupCode readXmlFile returns. With the password box ticked the
+    ''' DataSet is encrypted, so only its EncryptedData form is checked; the password is tried later.
+    ''' A missing, empty or foreign file fails.
+    ''' </summary>
+    Public Overrides Function gf_Validate() As Boolean
+        Dim msBackup As New MemoryStream
+        Try
+            If ptxtImportLocation Is Nothing OrElse Not File.Exists(ptxtImportLocation.Text) Then Return False
+            Using fsBackup As FileStream = File.OpenRead(ptxtImportLocation.Text)
+                If ptxtImportLocation.Text.IndexOf(".bz") = -1 Then
+                    fsBackup.CopyTo(msBackup)
+                Else
+                    ICSharpCode.SharpZipLib.BZip2.BZip2.Decompress(fsBackup, msBackup, False)
+                End If
+            End Using
+            If msBackup.Length = 0 Then Return False
+            msBackup.Position = 0
+
+            If pchkSetPassword IsNot Nothing AndAlso pchkSetPassword.Checked Then
+                Dim docBackup As New Xml.XmlDocument
+                docBackup.Load(msBackup)
+                Return docBackup.DocumentElement.LocalName = "EncryptedData"
+            End If
+
+            Dim dsBackup As New DataSet
+            dsBackup.ReadXml(msBackup)
+            If Not dsBackup.Tables.Contains("M_GroupProfile") Then Return False
+            With dsBackup.Tables("M_GroupProfile")
+                Return .Columns.Contains("GroupCode") AndAlso .Rows.Count > 0 AndAlso IsDBStrNull(.Rows(0)("GroupCode")) <> ""
+            End With
+        Catch ex As Exception
+            Return False
+        End Try
     End Function
 
 #Region "Declaration"

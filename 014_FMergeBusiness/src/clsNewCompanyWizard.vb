@@ -227,6 +227,9 @@ Partial Public Class clsNewCompanyWizard
             ProgressBarSetup.Maximum = 14
             ProgressBarSetup.Value = 0
 
+            ' The steps copy their rows from the template; without it nothing is created.
+            If Not pf_LoadTemplate() Then Return False
+
             ps_ShowStatus(ProgressBarSetup, lblStatus, "Create Company ....")
             ' The new group's code goes into the field sGroupCode, which the later steps read.
             If Not pf_CreateNewGroup(txtCompanyName, sGroupCode, chkIndustries, chkCustomerLocation, chkCustomerAssets, rbtnYear, rbtnQuarter, rbtnMonth, _
@@ -280,6 +283,38 @@ Partial Public Class clsNewCompanyWizard
             ps_ShowStatus(ProgressBarSetup, lblStatus, "Create SOCIE Category ....")
             If Not gf_SOCIE_Category() Then Return False
 
+            Return True
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Fills the template tables the creation steps read from NewCompanyTemplate.xml, which ships
+    ''' beside the program's assemblies: one DataSet table per template field, named as the field
+    ''' without its "dt".
+    ''' </summary>
+    Private Function pf_LoadTemplate() As Boolean
+        Try
+            Dim dsTemplate As New DataSet
+            dsTemplate.ReadXml(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(clsNewCompanyWizard).Assembly.Location), "NewCompanyTemplate.xml"), XmlReadMode.ReadSchema)
+            With dsTemplate.Tables
+                dtAccountType = .Item("AccountType")
+                dtIndustries = .Item("Industries")
+                dtCOALevelOne = .Item("COALevelOne")
+                dtCOALevelTwo = .Item("COALevelTwo")
+                dtCOALevelThree = .Item("COALevelThree")
+                dtCOATemplate = .Item("COATemplate")
+                dtCashFlowMainCat = .Item("CashFlowMainCat")
+                dtSubCatTemplate = .Item("SubCatTemplate")
+                dtTrxHeaderTemplate1 = .Item("TrxHeaderTemplate1")
+                dtCashFlowTransactionHeaderDetail = .Item("CashFlowTransactionHeaderDetail")
+                dtCustomizeReport = .Item("CustomizeReport")
+                dtCustomizeReportDetail = .Item("CustomizeReportDetail")
+                dtRatioReport = .Item("RatioReport")
+                dtRatioReportDetail = .Item("RatioReportDetail")
+            End With
             Return True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)

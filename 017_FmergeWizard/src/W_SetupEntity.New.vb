@@ -17,4 +17,13 @@ Partial Public Class W_SetupEntity
         InitializeComponent()
     End Sub
 
+    ''' <summary>
+    ''' Sets up the group and currency lookups, the region, country and business-type grids and the
+    ''' default combos that the pages and the save read, as the sibling wizards do on Load.
+    ''' </summary>
+    Private Sub W_SetupEntity_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        pclsWSetupEntity.gf_IntializeForm(cbogroup, dgvRegion, dgvCountry, dgvBusinessType, cboDefaultCustLoc, cboDefaultCustAssets, _
+                                          cboDefaultBusiness, cboCurrency, txtGroupShortName, txtShortName)
+    End Sub
+
 End Class
