@@ -3,13 +3,15 @@ Imports FMergeBusiness.clsData
 
 ''' <summary>
 ''' Key-financial journal screen. W_CopyJournalEntryData opens it by name, hands it the copied
-''' journal through gf_LoadWizardResult and saves it with gf_LoadWizardResultBatch.
+''' journal through gf_LoadWizardResult and saves it with gf_LoadWizardResultBatch;
+''' Trx_KeyFinancial_ReversalJrReminder opens it with a reversal through gf_LoadWizardSegmentResult.
 ''' </summary>
 Public Class Trx_KeyFinancial_JEntry
 
 #Region "Private Variables"
     Private pclsTrxKeyFinancial_JEntry As New clsTrxKeyFinancial_JEntry
     Private pclsJournal As New clsJournalEntry
+    Private pclsTrxReversalJournalReminder As New clsTrxReversalJournalReminder
     ''' <summary>
     ''' Code of the journal being replaced; empty for a new journal.
     ''' </summary>
@@ -68,8 +70,7 @@ Public Class Trx_KeyFinancial_JEntry
 
             For iRow As Integer = 0 To dgResult.Rows.Count - 1
                 If Not dgResult.Rows(iRow).IsNewRow Then
-                    dgvDetails.Rows.Add(1)
-                    rowDetails = dgvDetails.Rows(dgvDetails.Rows.Count - 1)
+                    rowDetails = dgvDetails.Rows(dgvDetails.Rows.Add(1))
                     rowDetails.Cells(0).Tag = dgResult.Rows(iRow).Cells("Fin_COA_Code").Tag
                     rowDetails.Cells(0).Value = dgResult.Rows(iRow).Cells("Fin_COA_Code").Value
                     rowDetails.Cells(1).Tag = dgResult.Rows(iRow).Cells("Fin_COA_Code").Tag
@@ -83,6 +84,86 @@ Public Class Trx_KeyFinancial_JEntry
                     rowDetails.Cells(2).Value = clsExtended.FormatNumber(dgResult.Rows(iRow).Cells("Debit").Value, False)
                     rowDetails.Cells(3).Value = clsExtended.FormatNumber(dgResult.Rows(iRow).Cells("Credit").Value, False)
                 End If
+            Next
+            dgvDetails.ClearSelection()
+
+            pclsJournal.gf_TotalDebitCredit(dgvDetails, txtTotalDebit, txtTotalCredit, txtDiff)
+            Return True
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The reversal reminder hands over a result grid whose lines carry their own segments, with
+    ''' one lookup that is the reporting group, or the entity when blnIsEntity is set. The lines
+    ''' keep the segments they are handed rather than the accounts' defaults.
+    ''' </summary>
+    Public Function gf_LoadWizardSegmentResult(ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, _
+                                               ByRef cboWizardGroupEntity As DrateTix.FMerge_LookUp, _
+                                               ByRef dtpWizardDate As FMergeControl.FMerge_DatePicker, _
+                                               ByRef sAggregateCode As String, _
+                                               ByRef blnChkReminder As Boolean, _
+                                               ByRef blnShow As Boolean, _
+                                               ByRef sRemark As String, _
+                                               ByRef blnIsEntity As Boolean, _
+                                               ByRef sJournalNo As String, _
+                                               ByRef sFinJournalCode As String, _
+                                               ByRef blnAutoReversal As Boolean, _
+                                               ByRef blnReclassType As Boolean, _
+                                               ByRef sConsolJournalNo As String) As Boolean
+        Try
+            If blnShow = True Then
+                Me.Show()
+            Else
+                Me.Hide()
+            End If
+
+            pclsTrxKeyFinancial_JEntry.gf_IntializeForm(dgvSummary, dgvDetails, cboEntity, cboInvestingCo, txtJournalNo, cboPeriod)
+
+            sFinCode = sFinJournalCode
+            sMainJEJournalNo = sConsolJournalNo
+            If sJournalNo <> "" Then txtJournalNo.Text = sJournalNo
+            txtRemarks.Text = sRemark
+            txtAggregate.Text = sAggregateCode
+            chkReminder.Checked = blnChkReminder
+            chkAutoReversal.Checked = blnAutoReversal
+            chkReclassType.Checked = blnReclassType
+
+            If blnIsEntity Then
+                cboInvestingCo.Text = ""
+                cboEntity.ReturnID(IsDBStrNull(cboWizardGroupEntity.Text("Fin_Entity_Main_Code")), "Fin_Entity_Main_Code")
+            Else
+                cboEntity.Text = ""
+                cboInvestingCo.ReturnID(IsDBStrNull(cboWizardGroupEntity.Text("Fin_BI_ReportingCode")), "Fin_BI_ReportingCode")
+            End If
+            dtpDate.Value = dtpWizardDate.Value
+
+            Dim rowDetails As DataGridViewRow
+            dgvDetails.Rows.Clear()
+
+            For iRow As Integer = 0 To dgResult.Rows.Count - 1
+                rowDetails = dgvDetails.Rows(dgvDetails.Rows.Add(1))
+                rowDetails.Cells(0).Tag = dgResult.Rows(iRow).Cells("Fin_COA_Code").Tag
+                rowDetails.Cells(0).Value = dgResult.Rows(iRow).Cells("Fin_COA_Code").Value
+                rowDetails.Cells(1).Tag = dgResult.Rows(iRow).Cells("Fin_COA_Code").Tag
+                rowDetails.Cells(1).Value = dgResult.Rows(iRow).Cells("Description").Value
+                rowDetails.Cells(4).Tag = IsDBStrNull(dgResult.Rows(iRow).Cells("IndustriesCode").Tag)
+                rowDetails.Cells(5).Tag = IsDBStrNull(dgResult.Rows(iRow).Cells("CustomerLocation").Tag)
+                rowDetails.Cells(6).Tag = IsDBStrNull(dgResult.Rows(iRow).Cells("CustomerAssets").Tag)
+
+                ' The segment descriptions are written to the row of the selected cell.
+                dgvDetails.ClearSelection()
+                rowDetails.Cells(0).Selected = True
+                With pclsTrxReversalJournalReminder
+                    .pf_RetrieveBusinessSegment(rowDetails.Cells(4).Tag, dgvDetails)
+                    .pf_RetrieveCustomerLocationAssets(rowDetails.Cells(5).Tag, dgvDetails, 5)
+                    .pf_RetrieveCustomerLocationAssets(rowDetails.Cells(6).Tag, dgvDetails, 6)
+                End With
+
+                rowDetails.Cells(2).Value = clsExtended.FormatNumber(dgResult.Rows(iRow).Cells("Debit").Value, False)
+                rowDetails.Cells(3).Value = clsExtended.FormatNumber(dgResult.Rows(iRow).Cells("Credit").Value, False)
             Next
             dgvDetails.ClearSelection()
 

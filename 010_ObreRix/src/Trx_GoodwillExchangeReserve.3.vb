@@ -12,7 +12,6 @@ Partial Public Class Trx_GoodwillExchangeReserve
         pclsPeriod = New clsPeriod
         pclsWGoodwill = New clsWGoodwill
         pclsWProcessOBTB = New clsWProcessOBTB
-        fMdiForm = New mdiMain
     End Sub
 
     Private Sub Trx_GoodwillExchangeReserve_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -11,7 +11,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
     Private pclsPeriod As clsPeriod
     Private pclsWGoodwill As clsWGoodwill
 
-    Private fMdiForm As mdiMain
+    Private fMdiForm As New mdiMain
 
     Private mblnDirty As clsData.Modified
 

@@ -75,4 +75,23 @@ Partial Public Class Trx_JournalEntry
 
     End Sub
 
+    ''' <summary>
+    ''' The reversal reminder and the unrealised-profit wizard hand over a result grid with segment
+    ''' columns, which gf_LoadRJEResult loads, with the aggregate lookup second and one group or
+    ''' entity lookup third: blnIsEntity tells it is the entity. sJournalNo and sFinJournalCode
+    ''' are what the wizard's reversal of the previous journal gave back.
+    ''' </summary>
+    Public Sub gf_LoadWizardSegmentResult(ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, ByRef cboWizardAggregate As DrateTix.FMerge_LookUp, ByRef cboWizardGroupEntity As DrateTix.FMerge_LookUp, ByRef dtpWizardDate As FMergeControl.FMerge_DatePicker, _
+                                          ByRef sAggregateCode As String, ByRef sChkIsGroup As Boolean, ByRef sChkSegment As Boolean, ByRef sChkReminder As Boolean, ByRef blnShow As Boolean, ByRef sRemark As String, _
+                                          ByRef blnIsEntity As Boolean, ByRef sJournalNo As String, ByRef sFinJournalCode As String, ByRef bChkAutoReversal As Boolean, ByRef bChkReclassType As Boolean)
+        Dim cboNone As New DrateTix.FMerge_LookUp
+        gf_LoadRJEResult(dgResult, IIf(blnIsEntity, cboWizardGroupEntity, cboNone), IIf(blnIsEntity, cboNone, cboWizardGroupEntity), dtpWizardDate, sAggregateCode, sChkIsGroup, sChkSegment, sChkReminder, _
+                         blnShow, sRemark, sJournalNo, sFinJournalCode, bChkAutoReversal, bChkReclassType)
+        Try
+            cboAggregate.ReturnID(IsDBStrNull(cboWizardAggregate.Text("Fin_Entity_Main_Code")), "Fin_Entity_Main_Code")
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+        End Try
+    End Sub
+
 End Class
