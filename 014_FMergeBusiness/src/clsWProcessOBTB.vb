@@ -108,7 +108,7 @@ Partial Public Class clsWProcessOBTB
             dgDetailEntry.Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn())
             dgDetailEntry.Columns(1).HeaderText = "Account Code"
             dgDetailEntry.Columns(1).Tag = "Fin_COA_Code"
-            dgDetailEntry.Columns(1).Width = Len(dgDetailEntry.Columns(0).HeaderText)
+            dgDetailEntry.Columns(1).Width = Len(dgDetailEntry.Columns(0).HeaderText) * 60
 
             dgDetailEntry.Columns.Insert(2, New FMerge_DataGridViewEntry.LookupColumn())
             dgDetailEntry.Columns(2).HeaderText = "Description"

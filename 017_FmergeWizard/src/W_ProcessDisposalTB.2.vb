@@ -173,7 +173,7 @@ Partial Public Class W_ProcessDisposalTB
     End Sub
     Private Sub WizardNextButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles btnNextPreAcq.Click, btnForexTBNext.Click, btnNext.Click, _
-            btnProgress.Click, _
+            btnProgress.Click, btnNextImport.Click, btnNextImportPreAcq.Click, _
             btnFinished.Click
 
         Select Case sender.name
@@ -321,7 +321,7 @@ Partial Public Class W_ProcessDisposalTB
         End Select
     End Sub
     Private Sub WizardBackButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
-        Handles btnBackPreAcq.Click, _
+        Handles btnBackPreAcq.Click, btnBackImport.Click, btnBackImportPreAcq.Click, _
             btnTBForexBack.Click, _
             btnCancel.Click
 

@@ -197,7 +197,7 @@ Partial Public Class W_ProcessDisposalTB
     ''' All panels are reset first, then the checked option decides what is shown. chkImportPreAcq
     ''' is checked only for the delete option.
     ''' </summary>
-    Private Sub rbtnDeletePreAcq_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbtnDeletePreAcq.CheckedChanged
+    Private Sub rbtnDeletePreAcq_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbtnDeletePreAcq.CheckedChanged, rbtnImportPreAcq.CheckedChanged
         ErrorProvider.Clear()
         pnlEntity.Visible = False
         pnlExchangeDiff.Visible = False
