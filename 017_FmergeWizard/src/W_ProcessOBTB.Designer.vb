@@ -77,6 +77,7 @@ Partial Class W_ProcessOBTB
     Public WithEvents lblImportTBText As System.Windows.Forms.Label
     Public WithEvents pnlPreAcq As System.Windows.Forms.Panel
     Public WithEvents rbtnAddAcq As System.Windows.Forms.RadioButton
+
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
