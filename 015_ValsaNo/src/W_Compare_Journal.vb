@@ -16,9 +16,125 @@ Partial Public Class W_Compare_Journal
     Private bCellIsChange As Boolean
     Private bIsLoadForm As Boolean
     Private blnRetrievePage3Data As Boolean
+    Private pclsTrxReversalJournalReminder As New FMergeBusiness.clsTrxReversalJournalReminder
+    Private pclsPeriod As New FMergeBusiness.clsPeriod
+    Private dtblCompareJr As DataTable
+#End Region
+
+#Region "Wizard"
+    Private Sub W_Compare_Journal_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        With pclsWCompareJournal
+            .gf_IntializeForm(cboVersion, cboEntity, cboPeriod, lblPeriod, cboAccCode, cboRoundCOACode, cboGroup)
+            .gf_IntializeForm(dgResultJournal)
+            .gf_IntializeForm(dgResult)
+        End With
+        ' The journal grid takes the column names that gf_Generate_Journal writes and the journal
+        ' entry screen reads.
+        pclsTrxReversalJournalReminder.gf_ReversalInitialize(dgJournal, 1)
+        If gf_ValidateAllowViewForm("CompareModuleTranx", UserGroupId, False) = False Then
+            Me.Close()
+        End If
+    End Sub
+
+    Private Sub WizardStep2_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardStep2.CloseFromBack
+        WizardStep0.IsCancel = False
+    End Sub
+
+    ''' <summary>
+    ''' Checks entity, period, version and the year lock, then loads what the selection has: the
+    ''' saved reclassification lines and variance/rounding accounts, and the comparison rows at
+    ''' the two rates. The journal date is the period's end date.
+    ''' </summary>
+    Private Sub WizardStep2_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardStep2.CloseFromNext
+        ErrorProvider.Clear()
+        WizardStep2.IsValidating = False
+        If cboEntity.Text.Trim = "" Then
+            ErrorProvider.SetError(cboEntity, resourcesError.GetString("InvalidEntity"))
+        ElseIf cboPeriod.Text.Trim = "" Then
+            ErrorProvider.SetError(cboPeriod, resourcesError.GetString("InvalidPeriod"))
+        ElseIf cboVersion.Text.Trim = "" Then
+            ErrorProvider.SetError(cboVersion, resourcesError.GetString("DefineData"))
+        ElseIf gf_ValidateYearLock(ErrorProvider, cboPeriod) Then
+            WizardStep2.IsValidating = True
+        End If
+        If WizardStep2.IsValidating = False Then Exit Sub
+
+        dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
+        bIsLoadForm = True
+        dgResultJournal.Rows.Clear()
+        With pclsWCompareJournal
+            .gf_RetrieveRecord(cboEntity, cboPeriod, cboVersion, dgResultJournal)
+            .gf_initializeAdjVarianceSegmentControl(cboAccCode, cboEntity, cboBusinessSegment, cboCustomerLocation, cboCustomerAssets, cboGroup)
+            .gf_initializeAdjVarianceSegmentControl(cboRoundCOACode, cboEntity, cboRoundBizSgmt, cboRoundCL, cboRoundCA, cboGroup)
+            .gf_RetrieveRecord(cboEntity, cboPeriod, cboVersion, cboAccCode, cboGroup, cboBusinessSegment, cboCustomerLocation, cboCustomerAssets, _
+                               chkFollow, cboRoundCOACode, cboRoundBizSgmt, cboRoundCL, cboRoundCA)
+            .gf_RetrieveCompareJr(dtblCompareJr, cboEntity, cboPeriod, cboVersion, numClosingRate, numAvrRate)
+        End With
+        bIsLoadForm = False
+        WizardStep0.IsCancel = True
+    End Sub
+
+    Private Sub WizardStep4_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardStep4.ShowFromNext
+        pclsWCompareJournal.gf_Generate_Result(dtblCompareJr, dgResult, dgResultJournal, cboAccCode, numAvrRate, numClosingRate, _
+                                               cboBusinessSegment, cboCustomerLocation, cboCustomerAssets, txtTotalTBAmt, txtRoundingVarinace)
+    End Sub
+
+    ''' <summary>
+    ''' Saves the lines and accounts of this selection, builds the journal from the result (its
+    ''' rounding line on the variance account and segments while chkFollow is ticked), reverses the
+    ''' aggregate's previous journal of that date and hands the journal to the journal entry screen.
+    ''' </summary>
+    Private Sub WizardStep4_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardStep4.CloseFromNext
+        WizardStep4.IsValidating = False
+        If gf_ValidateAllowProcessForm("CompareModuleTranx", UserGroupId) = False Then Exit Sub
+        If pclsWCompareJournal.gf_SaveRecord(cboEntity, cboPeriod, cboVersion, dgResultJournal, cboAccCode, cboBusinessSegment, cboCustomerLocation, cboCustomerAssets, _
+                                             chkFollow, cboRoundCOACode, cboRoundBizSgmt, cboRoundCL, cboRoundCA, Me.Name) = False Then Exit Sub
+        If chkFollow.Checked Then
+            pclsWCompareJournal.gf_Generate_Journal(dgJournal, dgResult, cboAccCode, txtRoundingVarinace, cboBusinessSegment, cboCustomerLocation, cboCustomerAssets)
+        Else
+            pclsWCompareJournal.gf_Generate_Journal(dgJournal, dgResult, cboRoundCOACode, txtRoundingVarinace, cboRoundBizSgmt, cboRoundCL, cboRoundCA)
+        End If
+        WizardStep4.IsValidating = True
+        If dgJournal.RowCount = 0 Then Exit Sub
+
+        Dim sJournalNo As String = "", sFinJournalCode As String = ""
+        pclsWCompareJournal.gf_ReversePreviousJournal(cboEntity.Text("Fin_Entity_Main_Code"), dtpDate, txtAggregate.Text, sJournalNo, sFinJournalCode)
+        ' Trx_JournalEntry is in ObreRix.exe, which refers to this part, so it is reached by name.
+        Dim asblname As New System.Reflection.AssemblyName
+        asblname.CodeBase = Application.StartupPath & "\ObreRix.exe"
+        Dim frm As Form = CType(Activator.CreateInstance(System.Reflection.Assembly.Load(asblname).GetType("ObreRix.Trx_JournalEntry", True, True)), Form)
+        frm.StartPosition = FormStartPosition.CenterScreen
+        CallByName(frm, "gf_LoadWizardResult", CallType.Method, dgJournal, cboEntity, cboGroup, dtpDate, txtAggregate.Text, False, False, False, True, "", sJournalNo, False, sFinJournalCode)
+        Me.Close()
+    End Sub
+
+    Private Sub cboAccCode_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboAccCode.Validated
+        pclsWCompareJournal.gf_initializeAdjVarianceSegmentControl(cboAccCode, cboEntity, cboBusinessSegment, cboCustomerLocation, cboCustomerAssets, cboGroup)
+        pclsWCompareJournal.gf_initializeAdjVarianceDefaultSegmentControl(cboAccCode, cboEntity, cboBusinessSegment, cboCustomerLocation, cboCustomerAssets)
+    End Sub
+
+    Private Sub cboRoundCOACode_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboRoundCOACode.Validated
+        pclsWCompareJournal.gf_initializeAdjVarianceSegmentControl(cboRoundCOACode, cboEntity, cboRoundBizSgmt, cboRoundCL, cboRoundCA, cboGroup)
+        pclsWCompareJournal.gf_initializeAdjVarianceDefaultSegmentControl(cboRoundCOACode, cboEntity, cboRoundBizSgmt, cboRoundCL, cboRoundCA)
+    End Sub
+
+    ''' <summary>
+    ''' Ticked, the rounding line takes the variance account and segments, so the rounding combos
+    ''' are shut, as gf_RetrieveRecord leaves them for a saved tick.
+    ''' </summary>
+    Private Sub chkFollow_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkFollow.CheckedChanged
+        cboRoundCOACode.Enabled = Not chkFollow.Checked
+        cboRoundBizSgmt.Enabled = Not chkFollow.Checked
+        cboRoundCL.Enabled = Not chkFollow.Checked
+        cboRoundCA.Enabled = Not chkFollow.Checked
+    End Sub
 #End Region
 
 #Region "Combobox Event"
+    Private Sub dgResultJournal_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgResultJournal.CellBeginEdit
+        pclsWCompareJournal.gf_DatagridLookupColumn(dgResultJournal, e.ColumnIndex, cboEntity, cboGroup)
+    End Sub
+
 
     ''' <summary>
     ''' Runs on both end-edit and cell-leave, so each branch does its work only while bCellIsChange
