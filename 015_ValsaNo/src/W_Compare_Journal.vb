@@ -104,7 +104,8 @@ Partial Public Class W_Compare_Journal
         asblname.CodeBase = Application.StartupPath & "\ObreRix.exe"
         Dim frm As Form = CType(Activator.CreateInstance(System.Reflection.Assembly.Load(asblname).GetType("ObreRix.Trx_JournalEntry", True, True)), Form)
         frm.StartPosition = FormStartPosition.CenterScreen
-        CallByName(frm, "gf_LoadWizardResult", CallType.Method, dgJournal, cboEntity, cboGroup, dtpDate, txtAggregate.Text, False, False, False, True, "", sJournalNo, False, sFinJournalCode)
+        ' gf_LoadRJEResult keeps the segments of each journal line.
+        CallByName(frm, "gf_LoadRJEResult", CallType.Method, dgJournal, cboEntity, cboGroup, dtpDate, txtAggregate.Text, False, False, False, True, "", sJournalNo, sFinJournalCode, False, False)
         Me.Close()
     End Sub
 
