@@ -5,7 +5,7 @@ Imports DrateTix
 Partial Public Class M_InvTELNODORSetup_Main
     Inherits bsForm
 
-    Private Sub dgvSummary_DoubleClick()
+    Private Sub dgvSummary_DoubleClick() Handles dgvSummary.DGV_Ext_CellDoubleClick
         ' An empty summary grid has no current row to read.
         If dgvSummary.dgvData.RowCount <= 0 Then
             Exit Sub
@@ -307,7 +307,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 #Region "Tool Bar Functions"
 
-    Private Sub tlbBsForm_ToolBarbtnClose_Click()
+    Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' iClickTime is 1 only while this close handling runs.
         iClickTime = 1
         Dim iResult As DialogResult
@@ -323,7 +323,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         iClickTime = 0
     End Sub
 
-    Private Sub tlbBsForm_ToolBarbtnDelete_Click()
+    Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click
         With pclsMInvTELNODORSetup
             If .gf_ValidateUserSecurities(False) Then
                 ' The checks run in a fixed order: security, the user's confirmation, delete

@@ -51,7 +51,8 @@ Partial Public Class M_InvTELNODORSetup_Main
     ''' </summary>
     Private mblnDirty As clsData.Modified
 
-    Private blnLoadForm As Boolean
+    ' True until Load has set the screen up, so the amount boxes' handlers skip the designer's "0".
+    Private blnLoadForm As Boolean = True
     Private ErrorProvider As New System.Windows.Forms.ErrorProvider
     Private blnTransactionSave As Boolean
 
@@ -84,9 +85,24 @@ Partial Public Class M_InvTELNODORSetup_Main
         InitializeComponent()
     End Sub
 
+    ' The set-up TabInfomation_Click runs for the summary tab; the screen counts as loading until it ends.
+    Private Sub M_InvTELNODORSetup_Main_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ClearForm()
+        pclsMInvTELNODORSetup.gf_IntializeForm(dgvSummary, dgvTranx, dgvSales, dgvCost, dgvUnrealProf, dgvDTA, cboPeriod, cboSellingEntity, cboBuyingEntity, cboTranxYearFilter, _
+                          cboSalesYearFilter, cboCostYearFilter, cboUnrealProfYearFilter, cboDTAYearFilter, _
+                          dtblTranx, dtblSales, dtblCosts, dtblUnrealProf, dtblDTA, cboInvestingCo, cboYear, cboLinkSetup, Name, dgvDisp, cboDispYearFilter, dtblDisp)
+        clearTabControlData() : ps_rbtnCheckedChanged_Details(True) : blnLoadForm = False
+        mblnDirty = clsData.Modified.No
+
+        'Check User Right
+        If Not clsData.gf_ValidateAllowViewForm("AdvInterCoSetup", clsData.UserGroupId, False) Then
+            Close()
+        End If
+    End Sub
+
 #Region "*********Toolbar Router*********"
 
-    Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click()
+    Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
 
         Dim oThread As System.Threading.Thread
         With pclsMInvTELNODORSetup
@@ -128,7 +144,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 
 
-    Private Sub tlbBsForm_ToolBarbtnSaveNNew_Click()
+    Private Sub tlbBsForm_ToolBarbtnSaveNNew_Click() Handles tlbBsForm.ToolBarbtnSaveNNew_Click
         Try
             Dim oThread As System.Threading.Thread
             With pclsMInvTELNODORSetup
@@ -183,7 +199,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         End Try
     End Sub
 
-    Private Sub tlbBsForm_ToolBarbtnUp_Click()
+    Private Sub tlbBsForm_ToolBarbtnUp_Click() Handles tlbBsForm.ToolBarbtnUp_Click
         With pclsMInvTELNODORSetup
 
             ' Only a Yes answer saves before moving. Any other answer moves to the previous record

@@ -11,7 +11,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 
     ''Toolbar -> Navigate Down
-    Private Sub tlbBsForm_ToolBarbtnDown_Click()
+    Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click
         With pclsMInvTELNODORSetup
             ' Only a Yes answer validates and saves first; any other answer moves on and drops
             ' unsaved edits.
@@ -78,14 +78,14 @@ Partial Public Class M_InvTELNODORSetup_Main
     ''' <summary>
     ''' Any edit marks the record dirty and drops earlier validation marks.
     ''' </summary>
-    Private Sub DetailDataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DetailDataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboUnrealProf.TextChanged, cboTaxExp.TextChanged, cboDeferTax.TextChanged, cboPurchaseOriCost.TextChanged, cboSales.TextChanged, cboTaxExpRealisation.TextChanged
         mblnDirty = Modified.Modified : ErrorProvider.Clear()
     End Sub
-    Private Sub MainDataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MainDataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCode.TextChanged, cboBuyingEntity.TextChanged, cboSellingEntity.TextChanged, cboPeriod.TextChanged, txtDesc.TextChanged, cboYear.TextChanged
         mblnDirty = Modified.Modified : ErrorProvider.Clear()
     End Sub
 
-    Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
 
         ' Index 0 resets to a blank record. Other tabs only refocus the code box and clear the
         ' dirty flag.
@@ -107,7 +107,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         End If
     End Sub
 
-    Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
         ErrorProvider.Clear()
         ' Acts only when the tab strip has focus, meaning the user is switching tab pages. Yes
         ' saves and starts a new record; any other answer discards and resets.

@@ -82,7 +82,7 @@ Partial Public Class M_InvTELNODORSetup_Main
 
 #Region "General"
 #Region "txtEstProjectValueBf_TextChanged"
-    Private Sub txtEstProjectValueBf_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtEstProjectValueBf_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtEstProjectValueBf.TextChanged
         If blnLoadForm = False Then
             ' Any user edit marks unsaved changes and drops error markers left from the last
             ' validation.
@@ -106,7 +106,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 #End Region
 #Region "txtAccProjectSalesBf_TextChanged"
-    Private Sub txtAccProjectSalesBf_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtAccProjectSalesBf_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAccProjectSalesBf.TextChanged
         If blnLoadForm = False Then
             mblnDirty = Modified.Yes
             ErrorProvider.Clear()
@@ -120,7 +120,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 #End Region
 #Region "txtEstProjectCostBf_TextChanged"
-    Private Sub txtEstProjectCostBf_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtEstProjectCostBf_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtEstProjectCostBf.TextChanged
         If blnLoadForm = False Then
             mblnDirty = Modified.Yes
             ErrorProvider.Clear()
@@ -134,7 +134,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 #End Region
 #Region "txtAccProjectCostBf_TextChanged"
-    Private Sub txtAccProjectCostBf_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtAccProjectCostBf_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAccProjectCostBf.TextChanged
         If blnLoadForm = False Then
             mblnDirty = Modified.Yes
             ErrorProvider.Clear()
@@ -148,7 +148,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 #End Region
 #Region "txtUnrealProf_TextChanged"
-    Private Sub txtUnrealProf_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtUnrealProf_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtUnrealProf.TextChanged
         If blnLoadForm = False Then
             mblnDirty = Modified.Yes
             ErrorProvider.Clear()
@@ -165,7 +165,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 #End Region
 #Region "txtUnrealProfReconBF_TextChanged"
-    Private Sub txtUnrealProfReconBF_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtUnrealProfReconBF_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtUnrealProfReconBF.TextChanged
         If blnLoadForm = False Then
             mblnDirty = Modified.Yes
             ErrorProvider.Clear()
@@ -180,7 +180,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 #End Region
 #Region "txtDeferTax_TextChanged"
-    Private Sub txtDeferTax_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtDeferTax_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDeferTax.TextChanged
         If blnLoadForm = False Then
             mblnDirty = Modified.Yes
             ErrorProvider.Clear()

@@ -26,7 +26,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         End With
     End Sub
 
-    Private Sub cboPeriod_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboPeriod_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboPeriod.TextChanged
         ' Skipped while blnLoadForm is set, so period text set during initialisation does not
         ' reload every grid. A blank period never triggers a load.
         If Not blnLoadForm Then
@@ -43,7 +43,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         End If
     End Sub
 
-    Private Sub cboYearFilter_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboYearFilter_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboTranxYearFilter.DataCompleteBinding, cboSalesYearFilter.DataCompleteBinding, cboCostYearFilter.DataCompleteBinding, cboUnrealProfYearFilter.DataCompleteBinding, cboDTAYearFilter.DataCompleteBinding, cboDispYearFilter.DataCompleteBinding
         ' One handler serves every year filter lookup. The sender must be the FMerge_LookUpDGV
         ' that raised the event, and its grid must contain these columns.
         Dim sender_cbo As FMerge_LookUpDGV
@@ -83,7 +83,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         pclsMInvTELNODORSetup.gf_InsertAmortiseData(dgvDisp, cboDispYearFilter.Text("Fin_Year_Code"))
     End Sub
 
-    Private Sub cboAccountCode_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
+    Private Sub cboAccountCode_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboTaxExp.DataCompleteBinding, cboDeferTax.DataCompleteBinding, cboUnrealProf.DataCompleteBinding, cboPurchaseOriCost.DataCompleteBinding, cboSales.DataCompleteBinding, cboTaxExpRealisation.DataCompleteBinding
         ' This handler is shared by account code lookups, and any lookup wired to it must expose
         ' these column names.
         Dim sender_cbo As FMerge_LookUpDGV
@@ -107,7 +107,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         End With
     End Sub
 
-    Private Sub cboTaxRateCategory_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cboTaxRateCategory_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboTaxRateCategory.TextChanged
         mblnDirty = clsData.Modified.Yes
         ErrorProvider.Clear()
         blnLoadForm = True
@@ -275,7 +275,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 
     'Screen summary
-    Private Sub dgvSummary_labelAdd()
+    Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
         ' gf_ClearForm runs before blnLoadForm is raised, so any guarded handler it triggers still
         ' runs.
         pclsMInvTELNODORSetup.gf_ClearForm(Me)

@@ -40,6 +40,8 @@ Public Class ScreenConstructorTests
     <Fact>
     Public Sub TELNODORSetupOpensTheLinkLookupWhenLinkIsTicked()
         Using frm As New ValsaNo.M_InvTELNODORSetup_Main
+            ' As its Load leaves it: the screen counts as loading until then.
+            frm.GetType().GetField("blnLoadForm", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(frm, False)
             Dim cboLinkSetup As Control = Find(frm, "cboLinkSetup")
             cboLinkSetup.Enabled = False
             CType(Find(frm, "chkLinkSetup"), CheckBox).Checked = True

@@ -1,0 +1,26 @@
+Imports System.Reflection
+
+''' <summary>
+''' The TELNODOR setup screen once its Load has set it up: a chosen period builds its grids and
+''' tables, and the amount boxes work out the effective tax rate.
+''' </summary>
+Public Class InvTELNODORSetupTests
+
+    <Fact>
+    Public Sub AmountBoxesWorkOutTheEffectiveTaxRate()
+        Using frm As New ValsaNo.M_InvTELNODORSetup_Main
+            Dim find As Func(Of String, Control) = Function(s) frm.Controls.Find(s, True)(0)
+            ' Load ends by setting blnLoadForm to False; its lookups need the database.
+            frm.GetType().GetField("blnLoadForm", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(frm, False)
+            find("cboPeriod").Text = "Jan 2026"
+
+            find("txtDeferTax").Text = "2400"
+            find("txtUnrealProf").Text = "20000"
+            find("txtUnrealProfReconBF").Text = "10000"
+
+            ' 2,400 deferred tax on 20,000 unrealised less 10,000 recognised is 24%.
+            Assert.Equal("Effective Tax Rate : 24.00%", find("lblEffectiveTaxRate").Text)
+        End Using
+    End Sub
+
+End Class
