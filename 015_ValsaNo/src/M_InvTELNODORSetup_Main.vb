@@ -110,12 +110,14 @@ Partial Public Class M_InvTELNODORSetup_Main
     Private Sub cboTaxRateCategory_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboTaxRateCategory.TextChanged
         mblnDirty = clsData.Modified.Yes
         ErrorProvider.Clear()
+        Dim blnWasLoading As Boolean = blnLoadForm
         blnLoadForm = True
         ' blnLoadForm is raised around the compute so that guarded handlers fired by the grid and
-        ' combo updates skip their reload. This handler has no guard of its own, so a tax rate
-        ' change during loading still marks the form dirty.
+        ' combo updates skip their reload, then put back as it was, so a load that sets the tax
+        ' rate (gf_RetrieveRecord) goes on counting as loading. This handler has no guard of its
+        ' own, so a tax rate change during loading still marks the form dirty.
         pclsMInvTELNODORSetup.gf_DGVCompute(4, 0, dgvTranx, dtblTranx, dgvSales, dtblSales, dgvCost, dtblCosts, dgvUnrealProf, dtblUnrealProf, dgvDTA, dtblDTA, cboTaxRateCategory, dgvDisp, dtblDisp)
-        blnLoadForm = False
+        blnLoadForm = blnWasLoading
     End Sub
 
     ''Get investing co

@@ -23,4 +23,19 @@ Public Class InvTELNODORSetupTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A record sets its tax rate as it loads; the amount boxes it fills after that are still left
+    ''' to the load.
+    ''' </summary>
+    <Fact>
+    Public Sub TaxRateSetWhileLoadingLeavesTheScreenLoading()
+        Using frm As New ValsaNo.M_InvTELNODORSetup_Main
+            Dim find As Func(Of String, Control) = Function(s) frm.Controls.Find(s, True)(0)
+            Dim sRate As String = find("lblEffectiveTaxRate").Text
+            find("cboTaxRateCategory").Text = "Standard"
+            find("txtDeferTax").Text = "2400"
+            Assert.Equal(sRate, find("lblEffectiveTaxRate").Text)
+        End Using
+    End Sub
+
 End Class
