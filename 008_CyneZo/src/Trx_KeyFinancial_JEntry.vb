@@ -4,7 +4,8 @@ Imports FMergeBusiness.clsData
 ''' <summary>
 ''' Key-financial journal screen. W_CopyJournalEntryData opens it by name, hands it the copied
 ''' journal through gf_LoadWizardResult and saves it with gf_LoadWizardResultBatch;
-''' Trx_KeyFinancial_ReversalJrReminder opens it with a reversal through gf_LoadWizardSegmentResult.
+''' Trx_KeyFinancial_ReversalJrReminder opens it with a reversal through gf_LoadWizardSegmentResult,
+''' which the user saves with the toolbar.
 ''' </summary>
 Public Class Trx_KeyFinancial_JEntry
 
@@ -21,6 +22,10 @@ Public Class Trx_KeyFinancial_JEntry
     ''' </summary>
     Private sMainJEJournalNo As String = ""
     Private ErrorProvider As New ErrorProvider()
+    ''' <summary>
+    ''' Dirty while a journal handed over by the reminder is not saved, so Close asks first.
+    ''' </summary>
+    Private mblnDirty As clsData.Modified
 #End Region
 
 #Region "Wizard Function"
@@ -168,6 +173,7 @@ Public Class Trx_KeyFinancial_JEntry
             dgvDetails.ClearSelection()
 
             pclsJournal.gf_TotalDebitCredit(dgvDetails, txtTotalDebit, txtTotalCredit, txtDiff)
+            mblnDirty = clsData.Modified.Dirty
             Return True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -195,6 +201,42 @@ Public Class Trx_KeyFinancial_JEntry
             gf_LoadWizardResultBatch = ex.Message
         End Try
     End Function
+#End Region
+
+#Region "Toolbar"
+    ''' <summary>
+    ''' Rights, then the validation, then the save of the journal the screen holds.
+    ''' </summary>
+    Private Function pf_SaveJournal() As Boolean
+        With pclsTrxKeyFinancial_JEntry
+            If Not .gf_ValidateUserSecurities(True) Then Return False
+            If Not .gf_Validate(dgvDetails, txtTotalDebit, txtTotalCredit, cboInvestingCo, cboEntity, ErrorProvider, txtJournalNo, dtpDate, IIf(sFinCode = "", 0, sFinCode), "", chkAutoReversal.Checked, chkReclassType.Checked) Then Return False
+            Return .gf_SaveRecord(sFinCode, dgvDetails, cboEntity, cboInvestingCo, dtpDate, txtRemarks, sMainJEJournalNo, txtJournalNo, txtAggregate, chkReminder, chkAutoReversal, ErrorProvider, chkReclassType, Me.Name)
+        End With
+    End Function
+
+    Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
+        If pf_SaveJournal() Then Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' After the save the screen is emptied for a new journal, which takes the next number.
+    ''' </summary>
+    Private Sub tlbBsForm_ToolBarbtnSaveNNew_Click() Handles tlbBsForm.ToolBarbtnSaveNNew_Click
+        If pf_SaveJournal() Then
+            pclsTrxKeyFinancial_JEntry.gf_ClearForm(Me)
+            sFinCode = ""
+            sMainJEJournalNo = ""
+            pclsTrxKeyFinancial_JEntry.gf_IntializeForm(dgvSummary, dgvDetails, cboEntity, cboInvestingCo, txtJournalNo, cboPeriod)
+            mblnDirty = clsData.Modified.No
+        End If
+    End Sub
+
+    Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
+        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+            tlbBsForm_ToolBarbtnSaveNClose_Click()
+        End If
+    End Sub
 #End Region
 
 End Class
