@@ -48,56 +48,8 @@ Public Class Trx_KeyFinancial_JEntry
                                         ByRef blnAutoReversal As Boolean, _
                                         ByRef blnReclassType As Boolean, _
                                         ByRef sConsolJournalNo As String) As Boolean
-        Try
-            If blnShow = True Then
-                Me.Show()
-            Else
-                Me.Hide()
-            End If
-
-            pclsTrxKeyFinancial_JEntry.gf_IntializeForm(dgvSummary, dgvDetails, cboEntity, cboInvestingCo, txtJournalNo, cboPeriod)
-
-            sFinCode = sFinJournalCode
-            sMainJEJournalNo = sConsolJournalNo
-            If sJournalNo <> "" Then txtJournalNo.Text = sJournalNo
-            txtRemarks.Text = sRemark
-            txtAggregate.Text = sAggregateCode
-            chkReminder.Checked = blnChkReminder
-            chkAutoReversal.Checked = blnAutoReversal
-            chkReclassType.Checked = blnReclassType
-
-            cboEntity.Text = ""
-            cboInvestingCo.ReturnID(IsDBStrNull(cboWizardGroup.Text("Fin_BI_ReportingCode")), "Fin_BI_ReportingCode")
-            dtpDate.Value = dtpWizardDate.Value
-
-            Dim rowDetails As DataGridViewRow
-            dgvDetails.Rows.Clear()
-
-            For iRow As Integer = 0 To dgResult.Rows.Count - 1
-                If Not dgResult.Rows(iRow).IsNewRow Then
-                    rowDetails = dgvDetails.Rows(dgvDetails.Rows.Add(1))
-                    rowDetails.Cells(0).Tag = dgResult.Rows(iRow).Cells("Fin_COA_Code").Tag
-                    rowDetails.Cells(0).Value = dgResult.Rows(iRow).Cells("Fin_COA_Code").Value
-                    rowDetails.Cells(1).Tag = dgResult.Rows(iRow).Cells("Fin_COA_Code").Tag
-                    rowDetails.Cells(1).Value = dgResult.Rows(iRow).Cells("Description").Value
-
-                    ' The default segments are written to the row of the selected cell.
-                    dgvDetails.ClearSelection()
-                    rowDetails.Cells(0).Selected = True
-                    pclsTrxKeyFinancial_JEntry.RetrieveDefaultCustLocAssetBusiness(cboEntity, cboInvestingCo, dgvDetails, IsDBStrNull(rowDetails.Cells(0).Tag))
-
-                    rowDetails.Cells(2).Value = clsExtended.FormatNumber(dgResult.Rows(iRow).Cells("Debit").Value, False)
-                    rowDetails.Cells(3).Value = clsExtended.FormatNumber(dgResult.Rows(iRow).Cells("Credit").Value, False)
-                End If
-            Next
-            dgvDetails.ClearSelection()
-
-            pclsJournal.gf_TotalDebitCredit(dgvDetails, txtTotalDebit, txtTotalCredit, txtDiff)
-            Return True
-        Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, True)
-            Return False
-        End Try
+        Return pf_LoadResult(dgResult, cboWizardGroup, False, False, dtpWizardDate, sAggregateCode, blnChkReminder, blnShow, sRemark, _
+                             sJournalNo, sFinJournalCode, blnAutoReversal, blnReclassType, sConsolJournalNo)
     End Function
 
     ''' <summary>
@@ -118,6 +70,23 @@ Public Class Trx_KeyFinancial_JEntry
                                                ByRef blnAutoReversal As Boolean, _
                                                ByRef blnReclassType As Boolean, _
                                                ByRef sConsolJournalNo As String) As Boolean
+        If Not pf_LoadResult(dgResult, cboWizardGroupEntity, blnIsEntity, True, dtpWizardDate, sAggregateCode, blnChkReminder, blnShow, sRemark, _
+                             sJournalNo, sFinJournalCode, blnAutoReversal, blnReclassType, sConsolJournalNo) Then Return False
+        mblnDirty = clsData.Modified.Dirty
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Fills the header and the lines from a wizard's result grid and shows the screen. The lookup
+    ''' is the reporting group, or the entity when blnIsEntity is set; with blnHandedSegments the
+    ''' lines keep the segments of the result grid's segment columns, otherwise each account takes
+    ''' its default segments.
+    ''' </summary>
+    Private Function pf_LoadResult(ByVal dgResult As DrateTix.FMerge_DataGridViewEntry, ByVal cboWizardGroupEntity As DrateTix.FMerge_LookUp, _
+                                   ByVal blnIsEntity As Boolean, ByVal blnHandedSegments As Boolean, ByVal dtpWizardDate As FMergeControl.FMerge_DatePicker, _
+                                   ByVal sAggregateCode As String, ByVal blnChkReminder As Boolean, ByVal blnShow As Boolean, ByVal sRemark As String, _
+                                   ByVal sJournalNo As String, ByVal sFinJournalCode As String, ByVal blnAutoReversal As Boolean, _
+                                   ByVal blnReclassType As Boolean, ByVal sConsolJournalNo As String) As Boolean
         Try
             If blnShow = True Then
                 Me.Show()
@@ -149,31 +118,36 @@ Public Class Trx_KeyFinancial_JEntry
             dgvDetails.Rows.Clear()
 
             For iRow As Integer = 0 To dgResult.Rows.Count - 1
-                rowDetails = dgvDetails.Rows(dgvDetails.Rows.Add(1))
-                rowDetails.Cells(0).Tag = dgResult.Rows(iRow).Cells("Fin_COA_Code").Tag
-                rowDetails.Cells(0).Value = dgResult.Rows(iRow).Cells("Fin_COA_Code").Value
-                rowDetails.Cells(1).Tag = dgResult.Rows(iRow).Cells("Fin_COA_Code").Tag
-                rowDetails.Cells(1).Value = dgResult.Rows(iRow).Cells("Description").Value
-                rowDetails.Cells(4).Tag = IsDBStrNull(dgResult.Rows(iRow).Cells("IndustriesCode").Tag)
-                rowDetails.Cells(5).Tag = IsDBStrNull(dgResult.Rows(iRow).Cells("CustomerLocation").Tag)
-                rowDetails.Cells(6).Tag = IsDBStrNull(dgResult.Rows(iRow).Cells("CustomerAssets").Tag)
+                If Not dgResult.Rows(iRow).IsNewRow Then
+                    rowDetails = dgvDetails.Rows(dgvDetails.Rows.Add(1))
+                    rowDetails.Cells(0).Tag = dgResult.Rows(iRow).Cells("Fin_COA_Code").Tag
+                    rowDetails.Cells(0).Value = dgResult.Rows(iRow).Cells("Fin_COA_Code").Value
+                    rowDetails.Cells(1).Tag = dgResult.Rows(iRow).Cells("Fin_COA_Code").Tag
+                    rowDetails.Cells(1).Value = dgResult.Rows(iRow).Cells("Description").Value
 
-                ' The segment descriptions are written to the row of the selected cell.
-                dgvDetails.ClearSelection()
-                rowDetails.Cells(0).Selected = True
-                With pclsTrxReversalJournalReminder
-                    .pf_RetrieveBusinessSegment(rowDetails.Cells(4).Tag, dgvDetails)
-                    .pf_RetrieveCustomerLocationAssets(rowDetails.Cells(5).Tag, dgvDetails, 5)
-                    .pf_RetrieveCustomerLocationAssets(rowDetails.Cells(6).Tag, dgvDetails, 6)
-                End With
+                    ' The segments are written to the row of the selected cell.
+                    dgvDetails.ClearSelection()
+                    rowDetails.Cells(0).Selected = True
+                    If blnHandedSegments Then
+                        rowDetails.Cells(4).Tag = IsDBStrNull(dgResult.Rows(iRow).Cells("IndustriesCode").Tag)
+                        rowDetails.Cells(5).Tag = IsDBStrNull(dgResult.Rows(iRow).Cells("CustomerLocation").Tag)
+                        rowDetails.Cells(6).Tag = IsDBStrNull(dgResult.Rows(iRow).Cells("CustomerAssets").Tag)
+                        With pclsTrxReversalJournalReminder
+                            .pf_RetrieveBusinessSegment(rowDetails.Cells(4).Tag, dgvDetails)
+                            .pf_RetrieveCustomerLocationAssets(rowDetails.Cells(5).Tag, dgvDetails, 5)
+                            .pf_RetrieveCustomerLocationAssets(rowDetails.Cells(6).Tag, dgvDetails, 6)
+                        End With
+                    Else
+                        pclsTrxKeyFinancial_JEntry.RetrieveDefaultCustLocAssetBusiness(cboEntity, cboInvestingCo, dgvDetails, IsDBStrNull(rowDetails.Cells(0).Tag))
+                    End If
 
-                rowDetails.Cells(2).Value = clsExtended.FormatNumber(dgResult.Rows(iRow).Cells("Debit").Value, False)
-                rowDetails.Cells(3).Value = clsExtended.FormatNumber(dgResult.Rows(iRow).Cells("Credit").Value, False)
+                    rowDetails.Cells(2).Value = clsExtended.FormatNumber(dgResult.Rows(iRow).Cells("Debit").Value, False)
+                    rowDetails.Cells(3).Value = clsExtended.FormatNumber(dgResult.Rows(iRow).Cells("Credit").Value, False)
+                End If
             Next
             dgvDetails.ClearSelection()
 
             pclsJournal.gf_TotalDebitCredit(dgvDetails, txtTotalDebit, txtTotalCredit, txtDiff)
-            mblnDirty = clsData.Modified.Dirty
             Return True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)

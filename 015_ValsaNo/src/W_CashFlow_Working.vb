@@ -585,11 +585,18 @@ Partial Public Class W_CashFlow_Working
     ''' </summary>
     Private Sub llblMIAcqDisp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles llblMIAcqDisp.Click
         For Each dgRow As DataGridViewRow In dgMIAcqDisp.Rows
-            If IsDBStrNull(dgRow.Cells("Code").Tag) <> "" Then
-                dgRow.Cells("Amount").Value = clsExtended.FormatNumber(pclsCashFlowStatement.gf_MIAcqDispAmount(dgRow.Cells("Code").Tag, cboPeriod, cboGroup, cboEntity, cboSubCategory), False)
-            End If
+            ps_RefreshMIAcqDispAmount(dgRow)
         Next
         ps_ComputeTotals(dgMIAcqDisp)
+    End Sub
+
+    ''' <summary>
+    ''' Fetches the amount of one NCI acquisition/disposal line that has a code.
+    ''' </summary>
+    Private Sub ps_RefreshMIAcqDispAmount(ByVal dgRow As DataGridViewRow)
+        If IsDBStrNull(dgRow.Cells("Code").Tag) <> "" Then
+            dgRow.Cells("Amount").Value = clsExtended.FormatNumber(pclsCashFlowStatement.gf_MIAcqDispAmount(dgRow.Cells("Code").Tag, cboPeriod, cboGroup, cboEntity, cboSubCategory), False)
+        End If
     End Sub
 
     ''' <summary>
@@ -597,9 +604,7 @@ Partial Public Class W_CashFlow_Working
     ''' </summary>
     Private Sub dgMIAcqDisp_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgMIAcqDisp.CellClick
         If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse Not TypeOf dgMIAcqDisp.Columns(e.ColumnIndex) Is DataGridViewButtonColumn Then Exit Sub
-        With dgMIAcqDisp.Rows(e.RowIndex)
-            If IsDBStrNull(.Cells("Code").Tag) <> "" Then .Cells("Amount").Value = clsExtended.FormatNumber(pclsCashFlowStatement.gf_MIAcqDispAmount(.Cells("Code").Tag, cboPeriod, cboGroup, cboEntity, cboSubCategory), False)
-        End With
+        ps_RefreshMIAcqDispAmount(dgMIAcqDisp.Rows(e.RowIndex))
         ps_ComputeTotals(dgMIAcqDisp)
     End Sub
 
