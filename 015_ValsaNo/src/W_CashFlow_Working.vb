@@ -332,7 +332,10 @@ Partial Public Class W_CashFlow_Working
     End Sub
 
     Private Sub WizardReconciliation_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardReconciliation.ShowFromNext
+        pclsCashFlowStatement.gf_ReconcilationMovement(txtTBBegin, txtTBEndPeriod, txtJournalEntries, txtJournalEntriesEnd, txtPreAcqBegin, txtDisposal, _
+                                                       txtTotalBegin, txtTotalEnd, txtDisposalBegin, txtEndPreAcq, cboPeriod.Text("Fin_Period_Code"), cboSubCategory, cboGroup, cboEntity)
         pclsWCashFlowWorking.gf_ReconcilationForexMovement(cboGroup, cboPeriod, cboEntity, cboSubCategory, txtTBForex, txtCashFlowForex, txtCashFlowSubGroupForex)
+        txtForexTotal_TextChanged(Nothing, Nothing)
     End Sub
 
     Private Sub WizardProgress_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardProgress.ShowFromNext
@@ -620,6 +623,16 @@ Partial Public Class W_CashFlow_Working
             txtNonCashWeightedAverage.TextChanged, txtAdjustedForex.TextChanged, txtAdjustedEquityForex.TextChanged, txtAdjustedForexManual.TextChanged
         txtForexTotal.Text = clsExtended.FormatNumber(IsDBNumberNull(txtTBForex.Text) + IsDBNumberNull(txtCashFlowForex.Text) + IsDBNumberNull(txtCashFlowSubGroupForex.Text) + IsDBNumberNull(txtNonCashWeightedAverage.Text) + _
                                                       IsDBNumberNull(txtAdjustedForex.Text) + IsDBNumberNull(txtAdjustedEquityForex.Text) + IsDBNumberNull(txtAdjustedForexManual.Text), False)
+    End Sub
+
+    ''' <summary>
+    ''' The reconciliation amount is the summary total, as the reconciliation export lays it out;
+    ''' variance = opening total - reconciliation amount + forex total - closing total, for example
+    ''' 1,000 - 200 + 50 - 850 = 0.
+    ''' </summary>
+    Private Sub txtForexTotal_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtForexTotal.TextChanged
+        txtReconciliationAmt.Text = txtSummaryTotal.Text
+        txtVariance.Text = clsExtended.FormatNumber(IsDBNumberNull(txtTotalBegin.Text) - IsDBNumberNull(txtReconciliationAmt.Text) + IsDBNumberNull(txtForexTotal.Text) - IsDBNumberNull(txtTotalEnd.Text), False)
     End Sub
 
     Private Sub btnSubCatDetail_Click(ByVal sender As Object) Handles btnSubCatDetail.Click, btnSubCatDetailBF.Click

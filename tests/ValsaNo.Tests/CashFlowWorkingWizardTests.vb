@@ -2,7 +2,7 @@ Imports System.Reflection
 
 ''' <summary>
 ''' The cash-flow working wizard keeps its selection page open, and says why, until a period is
-''' chosen.
+''' chosen; its reconciliation variance follows the forex total.
 ''' </summary>
 Public Class CashFlowWorkingWizardTests
 
@@ -17,6 +17,20 @@ Public Class CashFlowWorkingWizardTests
             Assert.False(wiz.Next())
             Assert.Same(pgSubsi, wiz.Page)
             Assert.Equal("Period cannot be blank.", ep.GetError(frm.Controls.Find("cboPeriod", True)(0)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReconciliationVarianceFollowsTheForexTotal()
+        Using frm As New ValsaNo.W_CashFlow_Working
+            Dim box = Function(sName As String) frm.Controls.Find(sName, True)(0)
+            box("txtTotalBegin").Text = "1,000"
+            box("txtSummaryTotal").Text = "200"
+            box("txtTotalEnd").Text = "850"
+            box("txtTBForex").Text = "50"
+            Assert.Equal("0", box("txtVariance").Text)
+            box("txtAdjustedForexManual").Text = "10"
+            Assert.Equal("10", box("txtVariance").Text)
         End Using
     End Sub
 
