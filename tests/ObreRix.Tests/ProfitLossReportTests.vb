@@ -1,0 +1,23 @@
+Imports ObreRix
+
+Public Class ProfitLossReportTests
+
+    ''' <summary>
+    ''' Process validates before it builds: with no period chosen the period is marked and no
+    ''' report window opens.
+    ''' </summary>
+    <Fact>
+    Public Sub Process_NoPeriod_MarksPeriodAndBuildsNoReport()
+        Using New MessageBoxCloser
+            Dim frm As New Rpt_Reports_IS
+            Dim fMdiForm As mdiMain = GetType(Rpt_Reports_IS).GetField("fMdiForm", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm)
+
+            frm.ProcessClick()
+
+            Assert.NotEqual("", fMdiForm.ErrorProvider.GetError(frm.cboFromPeriod))
+            Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) f.GetType.Name = "Rpt_Container")
+            frm.Dispose()
+        End Using
+    End Sub
+
+End Class
