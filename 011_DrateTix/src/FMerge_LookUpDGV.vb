@@ -7,7 +7,7 @@
 Public Class FMerge_LookUpDGV
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents dgvLookUp As New DataGridView
+    Public WithEvents dgvLookUp As New LookUpGrid
     Public WithEvents btnAdd As New Button
 
     ''' <summary>
@@ -84,4 +84,36 @@ Public Class FMerge_LookUpDGV
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' The list's grid. A column named that the rows lack comes back as a column of no grid, so a
+    ''' screen's DataCompleteBinding that hides it goes on to the columns that are there.
+    ''' </summary>
+    Public Class LookUpGrid
+        Inherits DataGridView
+
+        Public Shadows ReadOnly Property Columns() As LookUpColumns
+            Get
+                Return CType(MyBase.Columns, LookUpColumns)
+            End Get
+        End Property
+
+        Protected Overrides Function CreateColumnsInstance() As DataGridViewColumnCollection
+            Return New LookUpColumns(Me)
+        End Function
+    End Class
+
+    Public Class LookUpColumns
+        Inherits DataGridViewColumnCollection
+
+        Public Sub New(ByVal dgv As DataGridView)
+            MyBase.New(dgv)
+        End Sub
+
+        Default Public Overloads ReadOnly Property Item(ByVal columnName As String) As DataGridViewColumn
+            Get
+                Return If(MyBase.Item(columnName), New DataGridViewTextBoxColumn)
+            End Get
+        End Property
+    End Class
 End Class
