@@ -332,13 +332,13 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>
-		/// double.MaxValue as the minimum marks a range that was never loaded and is not reported
+		/// double.MaxValue as the minimum marks a range that was never loaded and is reported
 		/// as unset here.
 		/// </summary>
 		private bool IsRangeUnset()
 		{
 			if (this.dataMinimum == double.MaxValue)
-				return false;
+				return true;
 			if (this.dataMinimum == -double.MaxValue)
 				return true;
 			return this.dataMinimum > this.dataMaximum;
