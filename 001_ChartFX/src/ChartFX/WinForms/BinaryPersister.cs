@@ -329,12 +329,15 @@ namespace ChartFX.WinForms
 
 				string @namespace = type.Namespace;
 
+				if (@namespace == null)
+					@namespace = String.Empty;
+
 				_Writer.Write(@namespace);
 
 				string name = type.FullName;
 				// The part of the full name after the namespace is written, including the leading
-				// dot, for example ".Series" from "A.B.Series". A type with no namespace has a
-				// null Namespace, so this call would throw.
+				// dot, for example ".Series" from "A.B.Series". A type with no namespace is
+				// written with an empty namespace and its whole full name.
 				_Writer.Write(name.Substring(@namespace.Length));
 			}
 
