@@ -266,8 +266,8 @@ namespace ChartFX.WinForms
 			}
 
 			// Layout is held off while the parts are replaced one by one; this counter is
-			// decremented near the end, so every early return or throw between here and there
-			// leaves it raised.
+			// decremented near the end, so a throw between here and there, other than the build
+			// check below, leaves it raised.
 			this.frame.IgnoreLayout += 1;
 			if (forWriting && isPartial)
 			{
@@ -291,6 +291,9 @@ namespace ChartFX.WinForms
 				persist.Serialize("_Build", ref build, build);
 				if (build > CurrentFileBuild)
 				{
+					this.frame.IgnoreLayout -= 1;
+					this.AttachGlobalAttributes();
+					((IDisposable)persist).Dispose();
 					throw new FormatException(this.LookupText("InvalidFileVersion"));
 				}
 			}
