@@ -63,8 +63,9 @@ namespace ChartFX.WinForms
 			int seriesPerGroup = (numSeriesPaint != null) ? (int)numSeriesPaint : attributes.RequiredSeries;
 
 			// Totals are computed lazily on the first token that needs them and then reused for
-			// the rest of the mask.
+			// the rest of the mask; the series total is computed again when the series changes.
 			double seriesTotal = Hidden;
+			int seriesTotalIndex = -1;
 			double pointTotal = Hidden;
 			double unusedLow, unusedHigh;
 			int vIndex = 0, xIndex = 0, fromIndex = 0, legendIndex = 0, keyIndex = 0;
@@ -165,8 +166,10 @@ namespace ChartFX.WinForms
 							break;
 						case 'p':
 						case 't':
-							if (DataValues.IsHiddenValue(seriesTotal))
+							if (DataValues.IsHiddenValue(seriesTotal) || seriesTotalIndex != series) {
 								seriesTotal = data.GetSeriesTotal(series, out unusedLow, out unusedHigh);
+								seriesTotalIndex = series;
+							}
 							if (ch == 't') {
 								value = seriesTotal;
 							} else {
