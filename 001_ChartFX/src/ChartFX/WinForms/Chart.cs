@@ -633,6 +633,10 @@ namespace ChartFX.WinForms
 			{
 				source = seriesAttributes.GetSeriesAt (series);
 			}
+			if (source == null)
+			{
+				source = globalAttributes.GetSeriesAttributes (series);
+			}
 			count = source.k ();
 			if (count == 1)
 			{
