@@ -103,7 +103,7 @@ namespace ChartFX.WinForms
 				int pos = fTranspose ? column * height + row : index;
 				// A grid can have more cells than sub-commands; cells past the end get id -1,
 				// which builds a disabled, empty item rather than failing.
-				int cmdID = (pos <= count) ? ids[pos] : -1;
+				int cmdID = (pos < count) ? ids[pos] : -1;
 				Command ch = null;
 				int cmd = cmdID;
 				if (cmdID != -1 && (item.Style & CommandStyles.VirtualList) == 0)
