@@ -14,11 +14,11 @@ namespace ChartFX.WinForms {
 			if(m_bDetecting)return;
 			savedPoint =m_currentPoint;
 			// When painting the previous point's label, steps m_currentPoint back one step in the
-			// drawing direction; it is restored at the end, though the early returns below leave
-			// it stepped.
+			// drawing direction; it is restored at the end and before the hidden-value return
+			// below.
 			if(previous)m_currentPoint-=m_pointSign;
 			value=m_scaleInfo.m_data.Y[m_currentSeries, m_currentPoint];
-			if(DataValues.IsHiddenValue(value))return;
+			if(DataValues.IsHiddenValue(value)){m_currentPoint=savedPoint;return;}
 			offset=m_labelOffset;
 			angle=m_attributesThis.pointLabels.angle*10;
 			styles=ChartFX.WinForms.Internal.DrawTextStyles.NoClipping;
