@@ -238,8 +238,8 @@ namespace ChartFX.WinForms
 			else
 				gx = new ChartFX.WinForms.Internal.GraphicsEx(pea.Graphics, false);
 
-			// PaintInClient shrinks bounds by the frame it paints. The scale info and the cached
-			// image's location below use the shrunken rectangle.
+			// PaintInClient shrinks bounds by the frame it paints. The scale info below uses the
+			// shrunken rectangle, while the cached image covers the full client area.
 			PaintBar paintBar = this.core.Frame.PaintInClient(gx, ref bounds, PaintBar.Default | PaintBar.Legend);
 			this.ambient.UpdateScaleInfo(gx, false, bounds);
 			paintBar |= PaintBar.Complete;
@@ -247,7 +247,7 @@ namespace ChartFX.WinForms
 			this.core.BeginPaintBar(paintBar, gx);
 
 			if (cacheImage)
-				pea.Graphics.DrawImage(tempBitmap, bounds.Location);
+				pea.Graphics.DrawImage(tempBitmap, Point.Empty);
 
 			ChartFX.WinForms.Internal.ScaleInfoBase scaleInfo = si;
 
@@ -971,6 +971,7 @@ namespace ChartFX.WinForms
 		}
 		protected override void OnHandleDestroyed(EventArgs e)
 		{
+			base.OnHandleDestroyed(e);
 			ttm.a();
 			if (this.creditsBanner != null)
 			{
