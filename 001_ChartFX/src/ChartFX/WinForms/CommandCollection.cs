@@ -324,8 +324,8 @@ using System.Globalization;
 			}
 
 			_base = baseId;
-			// Without an explicit last ID, the range ends at _baseCount.
-			_last = (lastId == -1) ? _baseCount : lastId;
+			// Without an explicit last ID, the range ends at the last resource command.
+			_last = (lastId == -1) ? _base + _baseCount - 1 : lastId;
 			_nextIndex = _nextReserve = reserveBase;
 
 			if (_items == null)
@@ -528,7 +528,11 @@ using System.Globalization;
 								// so each one is mapped through GetCommandIndex.
 								int oi = (int)et.Current;
 								int i = GetCommandIndex(oi);
-								Internal.ICommand cmd1 = _items[i];
+								if (i == -1)
+								{
+									continue;
+								}
+								Internal.ICommand cmd1 = GetCommandAt(i);
 
 								if ((cmd1.State & Internal.CommandStates.Pushed) != 0)
 								{
@@ -1003,7 +1007,7 @@ using System.Globalization;
 
 		public void CopyTo(Command[] items, int index)
 		{
-			_items.CopyTo(items, index);
+			Array.Copy(_items, 0, items, index, _count);
 		}
 		
 		public int Count {get {return _count;}}
@@ -1016,7 +1020,7 @@ using System.Globalization;
 
 		void ICollection.CopyTo(Array array, int index)
 		{
-			_items.CopyTo(array, index);
+			Array.Copy(_items, 0, array, index, _count);
 		}
 		bool ICollection.IsSynchronized { get {return _items.IsSynchronized;}}
 		object ICollection.SyncRoot { get {return _items.SyncRoot;}}
