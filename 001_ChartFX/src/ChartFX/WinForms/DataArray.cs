@@ -336,7 +336,7 @@ namespace ChartFX.WinForms
 			set
 			{
 				_shared=value;
-				if (_vArr!=null)
+				if (value&&(_vArr!=null))
 				{
 					// Setting Shared to true collapses storage to one series; the point count is
 					// unchanged.
