@@ -313,7 +313,7 @@ namespace ChartFX.WinForms.DataProviders
 				}
 				else if (!FieldMapCollection.IsNullOrEmpty(srcFieldMap) && Labels)
 					items[i] = new RandomPropertyDescriptor(string.Format(CultureInfo.CurrentCulture, "{0}{1}", label, i), typeof(double), i);
-				else if (i == 0 && (style & RandomDataStyles.Labels) != 0)
+				else if (i == ((style & RandomDataStyles.XValues) != 0 ? 1 : 0) && (style & RandomDataStyles.Labels) != 0)
 					items[i] = new RandomPropertyDescriptor("Label", typeof(string), i);
 				else
 					items[i] = new RandomPropertyDescriptor(FieldName(i), typeof(double), i);
@@ -416,7 +416,10 @@ namespace ChartFX.WinForms.DataProviders
 			if (currentFieldUsage != FieldUsage.XValue)
 				next = lineY.GetTickValue(rnd, previous, crtIndex, hasFromValues, currentFieldUsage == FieldUsage.FromValue);
 			else
+			{
+				lineX.EnsurePoints(points);
 				next = lineX.GetTickValue(rnd, previous, crtIndex, false, false);
+			}
 
 			if (design == null || currentFieldUsage != FieldUsage.Value)
 				return next;
@@ -490,6 +493,15 @@ namespace ChartFX.WinForms.DataProviders
 				this.min = min;
 				this.points = points;
 				this.sorted = sorted;
+			}
+
+			internal void EnsurePoints(int points)
+			{
+				if (this.points != points)
+				{
+					this.points = points;
+					this.shadow = null;
+				}
 			}
 
 			public double GetTickValue(Random rnd, double previous, int index, bool isRange, bool isFrom)
