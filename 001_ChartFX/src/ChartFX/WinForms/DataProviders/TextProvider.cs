@@ -192,7 +192,7 @@ namespace ChartFX.WinForms.DataProviders
 			if (allStrings || m_hasColumnNames)
 			{
 				m_buffer = m_reader.ReadLine();
-				end = m_buffer.Length;
+				end = (m_buffer != null) ? m_buffer.Length : 0;
 				start = 0;
 				j = 0;
 				if (hasLegend)
@@ -201,7 +201,7 @@ namespace ChartFX.WinForms.DataProviders
 					ParseData(m_buffer, end, ref start, true);
 					j ++;
 				}
-				for (; j < m_columnCount; j ++)
+				for (; m_buffer != null && j < m_columnCount; j ++)
 				{
 					flags = ParseData(m_buffer, end, ref start, true);
 					type = GetColumnType(flags);
