@@ -233,10 +233,15 @@ namespace ChartFX.WinForms
             this._chart.BeginUpdate();
             this._f |= UpdateFlags.Updating;
 
-            this.ReadData();
-
-            this._f &= ~UpdateFlags.Updating;
-            this._chart.EndUpdate();
+            try
+            {
+                this.ReadData();
+            }
+            finally
+            {
+                this._f &= ~UpdateFlags.Updating;
+                this._chart.EndUpdate();
+            }
         }
 
         private void ReadData()
