@@ -366,7 +366,11 @@ namespace ChartFX.WinForms
 					{
 						// Doubling starts from the current allocation; below one step the
 						// allocation is set to exactly one step.
-						m_nPointsAllocated *= 2;
+						m_nPointsAllocated = Math.Max(m_nPointsAllocated, m_nPointGrowStep);
+						while (m_nPointsAllocated < points)
+						{
+							m_nPointsAllocated *= 2;
+						}
 					}
 					resized = true;
 				}
@@ -1092,7 +1096,7 @@ namespace ChartFX.WinForms
 			int points = m_originalValues.Points;
 
 			Axis ax = m_ambient.GlobalAttributes.axisX;
-			double first = m_arrayXValue.HasData ? m_arrayXValue[0, 0] : ax.Min;
+			double first = m_originalValues.m_arrayXValue.HasData ? m_originalValues.m_arrayXValue[0, 0] : ax.Min;
 			// double.MaxValue is treated as no usable axis minimum and starts the range at zero.
 			if (first == double.MaxValue)
 			{
@@ -1175,7 +1179,7 @@ namespace ChartFX.WinForms
 
 						// Shared X values are stored once, so only series 0 is written in that
 						// case.
-						if (hasX && (i == 0 || !m_arrayXValue.Shared))
+						if (hasX && (i == 0 || !m_originalValues.m_arrayXValue.Shared))
 						{
 							m_arrayXValue[i, index] = formulaX(m_originalValues.X, i, from, to);
 						}
