@@ -1816,7 +1816,7 @@ namespace ChartFX.WinForms
             }
             // The flat-mode border is drawn only when the pyramid has no internal border and
             // either has a border effect or a pen that is not transparent.
-            if (!this.attributes.Enabled && ((flags & Flag3D.InternalBorder) == 0) && ((effect != default(BorderEffect)) || (pen.Color != Color.Transparent)))
+            if (!this.attributes.Enabled && ((flags & Flag3D.InternalBorder) == 0) && ((effect != default(BorderEffect)) || ((pen != null) && (pen.Color != Color.Transparent))))
             {
                 if (flatOutline == null)
                 {
@@ -2218,8 +2218,8 @@ namespace ChartFX.WinForms
                 int passes = 1;
                 bool split = false;
                 // A slice that covers more than 180° while both ends are on the near half wraps
-                // across the far side. Its near wall is then drawn in two pieces: one ending at 0°
-                // and one starting at 180°.
+                // across the far side. Its near wall is then drawn in two pieces: one from the start
+                // to the edge of the near half it runs into, and one from the other edge to the end.
                 if ((Math.Abs(sweepAngle) > 180.0) && (start < 180.0) && (end < 180.0))
                 {
                     passes = 2;
@@ -2235,7 +2235,7 @@ namespace ChartFX.WinForms
                         {
                             if (sweepAngle > 0.0)
                             {
-                                to = 0f;
+                                to = 180f;
                             }
                             else
                             {
@@ -2248,7 +2248,7 @@ namespace ChartFX.WinForms
                         }
                         else
                         {
-                            from = 180f;
+                            from = 0f;
                         }
                     }
                     // Ends on the far half are clamped to 0° or 180°, whichever edge of the near
