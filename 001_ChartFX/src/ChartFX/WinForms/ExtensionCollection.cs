@@ -101,7 +101,8 @@ using System.Globalization;
       int n = 0, index;
       if (igt != null) {
         n = FindGalleryIndex (igt, out index);
-        galleries.Remove (n);
+        if (galleries != null)
+          galleries.Remove (n);
       }
       if (chart != null)
         ChartCommandRenderer.a (chart, n);
@@ -128,7 +129,7 @@ using System.Globalization;
       if (A_0) {
         // Only one gallery type can be the active one, so the loop stops after the first reset.
         foreach (object obj in this.MainList)
-          if (ResetGalleryAttributes (obj, chart))
+          if (chart != null && ResetGalleryAttributes (obj, chart))
             break;
 
         AttachToChart ((Chart) null);
@@ -144,8 +145,10 @@ using System.Globalization;
       // other slots are set to null, so InvokeExtensionMethod returns false for them until an item
       // of that kind is added again.
       typeLists[0].Clear();
-      if (A_0)
+      if (A_0) {
         chart = savedChart;
+        RefreshSeriesFlag();
+      }
     }
 
     private System.Collections.ArrayList MainList {
@@ -460,7 +463,8 @@ using System.Globalization;
     /// <include file='include/wf_global.xml' path='chartfx/method[@name="ExtensionCollection.Remove"]/*' />
     public void Remove(object obj) {
       RemoveFromTypeLists (obj);
-      ResetGalleryAttributes (obj, chart);
+      if (chart != null)
+        ResetGalleryAttributes (obj, chart);
 
       IExtensionX ext = obj as IExtensionX;
       if (ext != null) {
