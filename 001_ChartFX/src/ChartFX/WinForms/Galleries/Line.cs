@@ -93,7 +93,7 @@ namespace ChartFX.WinForms.Galleries {
 			else {
 				if (prevX!=x && (paintm.m_clippedFlagsLast&Outside.Vertical)==0)
 					Line.PaintLineSegment(paintm,x,prevY,prevX,prevY);
-				if (prevY!=y && (paintm.m_clippedFlags&Outside.Left)==0)
+				if (prevY!=y && (paintm.m_clippedFlags&Outside.Right)==0)
 					Line.PaintLineSegment(paintm,x,y,x,prevY);
 			}
 		}
