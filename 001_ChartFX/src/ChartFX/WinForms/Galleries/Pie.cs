@@ -914,7 +914,7 @@ namespace ChartFX.WinForms.Galleries
 
                 if (nDistance > nOuter || nDistance < nInner)
                 {
-                    if (!is3D || dAngle < Math.PI)
+                    if (!is3D || dAngle < 180)
                         return false;
 
                     ms.m_currentPoint = nPoint;
