@@ -346,9 +346,6 @@ namespace ChartFX.WinForms.Galleries
 				if( Clockwise )
 					ChartUtilities.SwapPoints( ref pts[1], ref pts[2] );
 
-				x1 = x2;
-				y1 = y2;
-
 				if( !paint.m_bDetecting ) {
 					if( bShadows )
 						fillBrush = new SolidBrush( sectorColor );
@@ -371,6 +368,9 @@ namespace ChartFX.WinForms.Galleries
 					if( ( i == 0 || gridMajorVisible ) && bShowLabels )
 						paint.m_gx.DrawLine( i == 0 ? axisYpen : xGridPen, x, y, x1, y1 );
 				}
+
+				x1 = x2;
+				y1 = y2;
 
 				if( bShadows ) {
 					if( i < ( nSectors + 1 ) / 2 )
@@ -496,7 +496,8 @@ namespace ChartFX.WinForms.Galleries
 					if( bCircular )
 						break;
 
-					paint.m_gx.DrawLine( yGridPen, x1, y1, x2, y2 );
+					if( i != 0 )
+						paint.m_gx.DrawLine( yGridPen, x1, y1, x2, y2 );
 					angle += fStep;
 					x1 = x2;
 					y1 = y2;
