@@ -178,13 +178,13 @@ namespace ChartFX.WinForms
 				if ( !saving)
 				{
 					this.updateLevel++;
-					this.ActivateGallery( gallery, (int)gallery, galleryType3, galleryType3 as IGalleryTypeEx, true);
+					this.ActivateGallery( gallery, (int)gallery > 20 ? this.attributes.galleryIndex : (int)gallery, galleryType3, galleryType3 as IGalleryTypeEx, true);
 					AmbientUtils.SetAmbient( this.attributes.galleryType, Ambient);
 					this.updateLevel--;
 					// Every cached gallery object other than the active one still needs the chart
 					// ambient set after loading.
 					IGalleryType[] array = this.galleryTypes;
-					for ( int num3 = 0; num3 < array.Length; num3++)
+					for ( int num3 = 0; array != null && num3 < array.Length; num3++)
 					{
 						IGalleryType galleryType4 = array[num3];
 						if ( galleryType4 != this.attributes.galleryType)
@@ -265,7 +265,7 @@ namespace ChartFX.WinForms
 		{
 			if ( !suppressActivation && this.GalleryTypeEx != null)
 			{
-				this.GalleryTypeEx.Activate(galleryIndex, false, -1, chart);
+				this.GalleryTypeEx.Activate(this.GalleryIndex, false, -1, chart);
 			}
 			// The cached fields in attributes must be refreshed right after the switch, or they
 			// keep the previous gallery's type and properties.
@@ -297,7 +297,7 @@ namespace ChartFX.WinForms
 		{
 			this.attributes.galleryType = this.GalleryType;
 			this.attributes.galleryTypeEx = this.GalleryTypeEx;
-			this.attributes.galleryIndex = (int)this.Gallery;
+			this.attributes.galleryIndex = this.GalleryIndex;
 			this.attributes.typeProp = this.TypeProp;
 		}
 
