@@ -504,8 +504,8 @@ namespace ChartFX.WinForms.Internal
 
 		/// <summary>
 		/// Bars are written as a run of records each preceded by _Pos = 1, ending with _Pos = 0.
-		/// Reading adds bars until the 0 marker, so the marker must always be written. Adornments
-		/// follow the bars in both directions.
+		/// Reading adds bars until the 0 marker, or until no further bar is found, since the XML
+		/// writer leaves the 0 marker out. Adornments follow the bars in both directions.
 		/// </summary>
 		void IPersistable.Serialize(bool fWrite, IPersistBase cache)
 		{
@@ -533,7 +533,9 @@ namespace ChartFX.WinForms.Internal
 					if(relPos==0)
 						break;
 
-					IDockableBar bar=(IDockableBar)cache.Serialize("_DockableBar",null, null, ObjFlags.Packed | ObjFlags.ReadArrayElement);
+					IDockableBar bar=(IDockableBar)cache.Serialize("_Contents",null, null, ObjFlags.Packed | ObjFlags.ReadArrayElement);
+					if(bar==null)
+						break;
 					Add(bar, false);
 				}
 			}
@@ -696,7 +698,7 @@ namespace ChartFX.WinForms.Internal
 				if(barImpl==null)
 					break;
 
-				if(barImpl.ZOrder>z)
+				if(barImpl.ZOrder>z || barImpl.ZOrder==0)
 					return nLoc;
 
 				nLoc++;
