@@ -601,7 +601,8 @@ namespace ChartFX.WinForms.Internal.UI
 			}
 			// This is reached only after validation and saving have succeeded and the select
 			// command was not handled.
-			chart.RaiseChangedByUser();
+			if (chart != null)
+				chart.RaiseChangedByUser();
 			return true;
 		}
 		void OnOkClick(object sender,System.EventArgs e)
