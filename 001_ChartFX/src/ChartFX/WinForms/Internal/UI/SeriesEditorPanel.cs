@@ -119,7 +119,10 @@ namespace ChartFX.WinForms.Internal.UI
             // The brush is created in InitInterface and released when the handle goes away.
             base.OnHandleDestroyed(e);
             if (fgBrush != null)
+            {
                 fgBrush.Dispose();
+                fgBrush = null;
+            }
         }
         private void InitInterface()
         {
@@ -317,7 +320,7 @@ namespace ChartFX.WinForms.Internal.UI
             fillMode = sselection.FillMode;
             fillColor = sselection.Color;
             if (fillColor.IsEmpty)
-                this.fillColor = ambientSelection.GetDefaultSeriesColor(0);
+                this.fillColor = ambientSelection.GetDefaultSeriesColor(selection >= 0 ? selection : 0);
 
             alternateColor = sselection.AlternateColor;
             gallery = sselection.Gallery;
@@ -463,6 +466,9 @@ namespace ChartFX.WinForms.Internal.UI
         {
             // Disabled lists use the control colour. Selected items use the translucent highlight
             // brush, and all other items use the window colour.
+            if (fgBrush == null)
+                fgBrush = new System.Drawing.SolidBrush(
+                    Color.FromArgb(64, SystemColors.Highlight.R, SystemColors.Highlight.G, SystemColors.Highlight.B));
             ev.Graphics.FillRectangle(
                 ((Control) sender).Enabled ? (((ev.State & DrawItemState.Selected) != 0) ? fgBrush : SystemBrushes.Window) : SystemBrushes.Control,
                 ev.Bounds);
