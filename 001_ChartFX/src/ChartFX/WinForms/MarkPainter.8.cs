@@ -39,7 +39,7 @@ namespace ChartFX.WinForms
 				{
 					// When every series is visible, each cell holds a fixed number of required
 					// series, so the cell number maps straight to a series index.
-					m_currentSeries=_volume/ul.GetReqSeries();
+					m_currentSeries=_volume*ul.GetReqSeries();
 				}
 				else
 				{
