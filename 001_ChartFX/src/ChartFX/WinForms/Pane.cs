@@ -510,6 +510,9 @@ namespace ChartFX.WinForms
       Rectangle titleBounds;
       Rectangle innerBounds;
 
+      if (!this.visible)
+        return null;
+
       // Axes are tested first, then the inner area, then the title. A hit on an axis takes
       // priority over a hit on the pane below it.
       hit = this.axes.a(painter, clipRects, x, y, skipInside);
@@ -889,6 +892,9 @@ namespace ChartFX.WinForms
       set
       {
         title = value;
+        AmbientUtils.SetAmbient(title, ambient);
+        if (title != null)
+          title.AlignmentDefault = StringAlignment.Near;
         this.RequestRepaint(RepaintFlags.PanesChanged | RepaintFlags.RepaintAll);
       }
     }
