@@ -493,6 +493,7 @@ namespace ChartFX.WinForms
 		{
 			bool value = false;
 			bool assemblyPushed = false;
+			bool typeFromFile = false;
 			if((fobj & ObjFlags.Reference)!=0)
 			{
 				string content = ReadValue( url );
@@ -527,6 +528,7 @@ namespace ChartFX.WinForms
 			else
 			{
 				type = ReadAttribute( "type" );
+				typeFromFile = type != null;
 				string assemblyName = ReadAttribute( "assembly" );
 				if(type!=null && assemblyName!=null)
 				{
@@ -550,6 +552,8 @@ namespace ChartFX.WinForms
 				else
 				{
 					newType = ReflectionHelper.ResolveType( _assemblyEntry, type );
+					if(newType != null && typeFromFile && newType.Assembly != _assemblyThis && !typeof(IPersistable).IsAssignableFrom(newType) && ((fobj & ObjFlags.Collection)==0 || !typeof(IEnumerable).IsAssignableFrom(newType)))
+						newType = null;
 					if(newType == null)
 					{
 						process = false;
