@@ -276,10 +276,10 @@ namespace ChartFX.WinForms
 			{
 				Point point = this.GetAnchor();
 				Point point2 = other.GetAnchor();
-				// The angle is measured in screen coordinates, where Y grows downward. For
-				// example, an other anchor at (10, 10) from (0, 0) gives 45 degrees, which marks
+				// The Y difference is negated because screen Y grows downward. For
+				// example, an other anchor at (10, -10) from (0, 0) gives 45 degrees, which marks
 				// TopRight as taken.
-				double num = Math.Atan2((double)(point2.Y - point.Y), (double)(point2.X - point.X));
+				double num = Math.Atan2((double)(point.Y - point2.Y), (double)(point2.X - point.X));
 				double num2 = num * 57.295779513082323;
 				if (num2 < 0.0)
 				{
@@ -363,7 +363,7 @@ namespace ChartFX.WinForms
 				// instance is reset for the next pass.
 				PointLabel clone = (PointLabel)base.MemberwiseClone();
 				this.sides = this.originalSides;
-				this.placement = 0;
+				this.placement = this.originalPlacement;
 				return clone;
 			}
 			public void Draw(IGraphicsEx graphics, StringFormat format)
