@@ -278,6 +278,9 @@ namespace ChartFX.WinForms
 			// Dirty2 makes Serialize store this item list.
 			this.flags |= ToolBarFlags.Dirty2;
 			this.items = items;
+			this.hilitedItem = -1;
+			this.toolTipItem = -1;
+			this.pushedItem = -1;
 			MeasureToolBarItems();
 			Repaint();
 		}
@@ -686,7 +689,8 @@ namespace ChartFX.WinForms
 				// The command's menu or popup is anchored at the item's bottom-left corner.
 				_commandCollection.PushCommand(Control, item.CommandIndex, item.Command, new Point(item.ItemRect.Left, item.ItemRect.Bottom), null, menuFlags);
 
-				InvalidateItem(this.hilitedItem);
+				if(this.hilitedItem != -1)
+					InvalidateItem(this.hilitedItem);
 
 				this.flags &= ~ToolBarFlags.MenuOpen;
 			}
@@ -874,6 +878,7 @@ namespace ChartFX.WinForms
 				items = new ToolBarItem[position + 1];
 				MoveToolBarItems(items, 0, position + 1);
 				items[position] = item;
+				SetItems(items);
 				return;
 			}
 			index = items.Length;
