@@ -68,6 +68,7 @@ namespace ChartFX.WinForms
 				{
 					this.customformat = null;
 					this.flag34 = -1;
+					this.flags &= ~ValueFormatFlags.HasCustomFormat;
 				}
 
 				pb.Serialize("CustomFormat", ref this.customformat);
@@ -114,13 +115,12 @@ namespace ChartFX.WinForms
 		/// </summary>
 		internal void RefreshFormat(bool repaint)
 		{
-			if ((this.flags & ValueFormatFlags.HasCustomFormat) != 0)
-			{
-				return;
-			}
-
 			char previous = this.FirstFormatChar();
-			this.customformat = this.GetFormat();
+
+			if ((this.flags & ValueFormatFlags.HasCustomFormat) == 0)
+			{
+				this.customformat = this.GetFormat();
+			}
 
 			if (repaint && (this.stateobject != null))
 			{
@@ -295,6 +295,7 @@ namespace ChartFX.WinForms
 			string text2 = this.customformat;
 			int num1 = this.flag34;
 			this.customformat = this.GetFormat();
+			this.flag34 = -1;
 			string text1 = this.FormatNumber(d);
 			this.customformat = text2;
 			this.flag34 = num1;
