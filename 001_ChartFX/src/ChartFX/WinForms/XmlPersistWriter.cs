@@ -97,9 +97,9 @@ namespace ChartFX.WinForms {
             if (val != null && !val.Equals(defval)) {
                 FlushAppend();
                 if (s != null)
-                    WriteLine("<{2}{0}>{1}</{2}{0}>", s.ToUpper(culture), SecurityElement.Escape(val.ToString()), currentTitle);
+                    WriteLine("<{2}{0}>{1}</{2}{0}>", s.ToUpper(culture), SecurityElement.Escape(Convert.ToString(val, culture)), currentTitle);
                 else
-                    WriteLine("{0}", SecurityElement.Escape(val.ToString()));
+                    WriteLine("{0}", SecurityElement.Escape(Convert.ToString(val, culture)));
                 return true;
             }
 			return false;
