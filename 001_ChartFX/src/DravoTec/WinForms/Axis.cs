@@ -128,19 +128,21 @@ namespace ChartFX.WinForms
 
 			LabelRotation bestRotation = LabelRotation.Normal;
 			// The loop tries each remaining layout in enum order. A layout is kept only when it
-			// strictly shrinks the step against the layout tried just before it.
+			// strictly shrinks the step against the best layout found so far.
+			double previousStep = Math.Abs( majorStep );
 			for( LabelRotation rotation = LabelRotation.TwoLevels; rotation <= LabelRotation.Rotate90; rotation++ )
 			{
-				double previousStep = Math.Abs( majorStep );
 				ApplyRotationMode( rotation );
 				ComputeLabelLayout( scaleInfo, num, availableSpace, size, flag );
 				if( Math.Abs( majorStep ) < previousStep )
 				{
 					bestRotation = rotation;
+					previousStep = Math.Abs( majorStep );
 				}
 			}
 
 			ApplyRotationMode( bestRotation );
+			ComputeLabelLayout( scaleInfo, num, availableSpace, size, flag );
 			// Repaint runs only when the chosen layout differs from the one on entry, so a stable
 			// layout causes no extra paints.
 			if( ( styles != previousStyles ) || ( previousAngle != rotationAngle ) )
