@@ -100,8 +100,9 @@ namespace ChartFX.WinForms
 			hlmgr.ShowHighlightedObject(highlightableInfo, System.Windows.Forms.MouseButtons.Right);
 			// The flag pairs this Lock(1) with a single Lock(-1) in ReleaseHighlight, so repeated
 			// releases cannot unbalance the lock count.
+			if (!highlightLocked)
+				hlmgr.Lock(1);
 			highlightLocked = true;
-			hlmgr.Lock(1);
 			// Checks Enabled before locking, so a disabled highlight never sets highlightLocked,
 			// and ReleaseHighlight then does nothing.
 			commandBridge.suppressNotify = true;
