@@ -126,7 +126,7 @@ namespace ChartFX.WinForms
 				// highlight.
 				if (highlightState != HighlightState.Highlighted)
 				{
-					flag = this.owner.ApplyCellStyle(this.graphics, column, row, bounds, ref this.font, ref this.color);
+					flag |= this.owner.ApplyCellStyle(this.graphics, column, row, bounds, ref this.font, ref this.color);
 				}
 				if (text != null)
 				{
