@@ -1371,8 +1371,8 @@ namespace ChartFX.WinForms
 
     void IDockableBarMouse.OnMouseLeave()
     {
-      // The leave notice goes to highlighting only while a scroll bar is being dragged.
-      if (this.activeScrollBar == null)
+      // The leave notice goes to highlighting only while no scroll bar is being dragged.
+      if (this.activeScrollBar != null)
         return;
 
       if (this.verticalState.highlightIndex == -1)
@@ -1693,7 +1693,7 @@ namespace ChartFX.WinForms
         rectLok.Width = contentRect.X + ChartUtilities.a(n + 1, contentRect.Width, horizontalState.VisibleCount) - rectLok.X;
         rcol.X = rectLok.X;
 
-        if (interlaced == Interlaced.Vertical && (n + horizontalState.ScrollOffset) % 2 == 0)
+        if (interlaced == Interlaced.Vertical && (n + horizontalState.ScrollOffset) % 2 == 1)
           gx.FillRectangle(altBrush, rcol.X + 1, contentRect.Y + 1, columnWidth, contentRect.Height - 1);
 
         gx.FillRectangle(lineBrush, rcol);
@@ -1808,8 +1808,8 @@ namespace ChartFX.WinForms
         vp.X = vp.Right;
       }
 
-      // The loop ends with the row-header labels, not the column ones.
-      verticalState.labels.AfterLoop(sc);
+      // The loop ends with the column-header labels.
+      horizontalState.labels.AfterLoop(sc);
     }
 
     private void PaintCells(ref CellPainter a)
