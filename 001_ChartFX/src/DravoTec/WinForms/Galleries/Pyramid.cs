@@ -167,7 +167,7 @@ namespace ChartFX.WinForms.Galleries {
 
                 if (p.m_pointSign >= 0) {
                     if (grDist)
-                        nHeight = (int)(System.Math.Abs(p.m_dValue) / p.m_dTotalSeries * nOriginalHeight);
+                        nHeight = (int)(p.m_dAcumMax / p.m_dTotalSeries * nOriginalHeight);
                     else {
                         // The non-distributed mode sizes by area. Cumulative share times the area
                         // budget gives the triangle area above this slice's edge, and for a
