@@ -83,7 +83,7 @@ namespace ChartFX.WinForms
 			// Indices past the buffer wrap, so with a buffer of 100 index 250 becomes 50.
 			index %= this.bufferSize;
 			if ((this.realTimeFlags & RealTimeFlags.AddingValuesAdd) != 0)
-				decPointsOffset = isFull ? index : (this.da.Points - index - 1);
+				decPointsOffset = isFull ? index : (index + this.pointOffset);
 			else if ((this.realTimeFlags & RealTimeFlags.AddingValuesInsert) != 0 && isFull)
 			{
 				// When inserting into a full buffer, the index counts back from the buffer end.
