@@ -180,9 +180,11 @@ internal sealed class PersistReader : PersistBase, IPersistBase
 
 	public object Serialize(string name, object v, string type, ObjFlags flags)
 	{
-		// The type name is prefixed with "SysaVo.ChartFX." and resolved only in this assembly; an
-		// unknown type gives null rather than an error.
+		// The type name is first resolved in this assembly with the "SysaVo.ChartFX." prefix, then as
+		// given in the drawing assembly or the framework; an unknown type gives null rather than an error.
 		Type realType = _removedAssembly.GetType("SysaVo.ChartFX." + type);
+		if(realType == null && type != null)
+			realType = typeof(Gdi.Image).Assembly.GetType(type) ?? Type.GetType(type);
 
 		if(realType == null)
 			return null;
