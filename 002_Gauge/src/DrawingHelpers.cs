@@ -220,9 +220,8 @@ internal class DrawingHelpers
 
 			case ImageLayout.Center:
 				size = image.Size;
-				// The offset is relative to rect's size only and does not add rect.Left or
-				// rect.Top.
-				g.DrawImage(image, (rect.Width - size.Width) / 2, (rect.Height - size.Height) / 2);
+				// The image is centered inside rect, offset from rect.Left and rect.Top.
+				g.DrawImage(image, rect.Left + (rect.Width - size.Width) / 2, rect.Top + (rect.Height - size.Height) / 2);
 				break;
 
 			case ImageLayout.Stretch:
@@ -304,9 +303,11 @@ internal class DrawingHelpers
 		if (typeName == null)
 			return null;
 
-		// The expected form is "TypeName, AssemblyName". Without a comma, parts[1] throws
-		// IndexOutOfRangeException, which none of the catch blocks handle.
+		// The expected form is "TypeName, AssemblyName". Without a comma, null is returned.
 		string[] parts = typeName.Split(new char[] { ',' });
+
+		if (parts.Length < 2)
+			return null;
 
 		try
 		{
@@ -556,7 +557,7 @@ internal class DrawingHelpers
 			count++;
 		}
 
-		// The drop-down list shows at most 12 rows; for a range, every value is shown.
+		// The drop-down list shows at most 12 rows; for a range, up to 100 values are shown.
 		cb.MaxDropDownItems = Math.Min(count, 12);
 	}
 
@@ -565,7 +566,7 @@ internal class DrawingHelpers
 		for (int i=iMin; i <= iMax; i++)
 			cb.Items.Add(i);
 
-		cb.MaxDropDownItems = iMax - iMin + 1;
+		cb.MaxDropDownItems = Math.Min(iMax - iMin + 1, 100);
 	}
 
 	internal static void DisposeFont(ref Font font, bool dispose)
