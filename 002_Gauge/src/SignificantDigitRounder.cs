@@ -25,7 +25,7 @@ internal sealed class SignificantDigitRounder
 	{
 		// dMax must be at least as far from zero as d, with the same sign; otherwise an
 		// ArgumentException is thrown.
-		if ((d > 0 && d < dMax) || (d < 0 && d > dMax))
+		if ((d > 0 && d > dMax) || (d < 0 && d < dMax))
 			throw new System.ArgumentException();
 
 		// Zero gives 0 in Inclusive mode and 100 otherwise.
