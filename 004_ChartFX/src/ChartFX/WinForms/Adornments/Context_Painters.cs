@@ -298,7 +298,7 @@ namespace ChartFX.WinForms.Adornments
 		}
 
 		/// <summary>
-		/// Each side is inset by its measured image only when the base class did not inset it; the
+		/// Each side is inset by its larger corner only when the base class did not inset it; the
 		/// result is always true.
 		/// </summary>
 		public override bool InsetClientRect(ref Rectangle rc, bool bulk, AdornmentPainter painter)
@@ -307,10 +307,10 @@ namespace ChartFX.WinForms.Adornments
 			{
 				// For example, a 6-pixel top and a 4-pixel bottom move Y down by 6 and shrink
 				// Height by 10.
-				Size sizeTop = MeasureImage(BorderRegion.Top);
-				Size sizeBottom = MeasureImage(BorderRegion.Bottom);
-				Size sizeLeft = MeasureImage(BorderRegion.Left);
-				Size sizeRight = MeasureImage(BorderRegion.Right);
+				Size sizeTop = MeasureSide(BorderRegion.Top);
+				Size sizeBottom = MeasureSide(BorderRegion.Bottom);
+				Size sizeLeft = MeasureSide(BorderRegion.Left);
+				Size sizeRight = MeasureSide(BorderRegion.Right);
 				
 				rc.Y += sizeTop.Height;
 				rc.Height -= (sizeTop.Height + sizeBottom.Height);
@@ -336,6 +336,16 @@ namespace ChartFX.WinForms.Adornments
 				return locator.Locate(pos).Bounds.Size;
 			}
 
+			return new Size(0, 0);
+		}
+
+		/// <summary>
+		/// The thickness of a side for the client inset, taken from its corner pieces; the side
+		/// pieces themselves are painted at their own size from MeasureImage.
+		/// </summary>
+		Size MeasureSide(BorderRegion pos)
+		{
+			ImageLocator locator = PrimaryLocator.IsEmpty() ? SecondaryLocator : PrimaryLocator;
 			BorderRegion first;
 			BorderRegion second;
 
