@@ -96,7 +96,7 @@ namespace ChartFX.WinForms.Adornments
 		{
 			Color clrBack = ai.clrBack;
 			// With no explicit background, use the frame's master display colour.
-			if (clrBack.IsEmpty)
+			if (clrBack.IsEmpty && ai.host != null)
 				clrBack = ((IAmbientDisplay)ai.host.FrameAmbient).GetElementColor(ElementColor.DisplayMaster);
 
 			// With no image, the view is only filled with the background colour.
@@ -377,6 +377,7 @@ namespace ChartFX.WinForms.Adornments
 
 			AdornmentInfo ai = default;
 			ai.clrExternal = clrExternal;
+			ai.clrBack = clrExternal;
 
 			PaintInfo pi = default;
 			pi.adornment = this;
