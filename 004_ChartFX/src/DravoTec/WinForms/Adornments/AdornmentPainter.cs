@@ -69,9 +69,8 @@ namespace ChartFX.WinForms.Adornments
       if (aParts.Length==3)
       {
         nIndex=0;
-        // Three parts leave alpha at 0, so "255,0,0" yields a fully transparent red rather than an
-        // opaque one.
-        nAlpha=0;
+        // Three parts give full alpha, so "255,0,0" yields an opaque red.
+        nAlpha=255;
       }
       else if (aParts.Length==4)
       {
