@@ -480,10 +480,10 @@ namespace ChartFX.WinForms.Adornments
 				float[] posts = null;
 				float[] factors = null;
 
-				// A non-null Position, even an empty one, overrides the EffectArea positions;
-				// reading the Position or Factor property creates the collection, which switches
-				// this branch off.
-				if (this.M_Position != null)
+				// A non-empty Position overrides the EffectArea positions; an empty collection,
+				// such as one created by reading the Position or Factor property, leaves the
+				// EffectArea blend in place.
+				if (this.M_Position != null && this.M_Position.Count > 0)
 				{
 					posts = new float[this.M_Position.Count];
 					this.M_Position.CopyTo(posts, 0);
@@ -498,7 +498,7 @@ namespace ChartFX.WinForms.Adornments
 					posts[2] = 1f;
 				}
 
-				if (this.M_Factor != null)
+				if (this.M_Factor != null && this.M_Factor.Count > 0)
 				{
 					factors = new float[this.M_Factor.Count];
 					this.M_Factor.CopyTo(factors, 0);
