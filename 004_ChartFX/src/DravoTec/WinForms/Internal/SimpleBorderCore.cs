@@ -160,7 +160,7 @@ namespace ChartFX.WinForms.Internal
 				}
 			}
 			// Middle fills what remains after the bands, so it must follow both band draws.
-			if ((wFlags & BorderCoreFlag.Middle)!=0)
+			if (gx!=null && (wFlags & BorderCoreFlag.Middle)!=0)
 			{
 				using (Brush brush=new SolidBrush(clr))
 					gx.FillRectangle(brush, rcDraw);
