@@ -591,6 +591,11 @@ namespace ChartFX.WinForms
 			}
 			else
 			{
+				// A type from another assembly is only made when it is persistable or a collection
+				if (type != null && type.Assembly != this._assem && !typeof(IPersistable).IsAssignableFrom(type) && (bflags != 2 || !typeof(System.Collections.IEnumerable).IsAssignableFrom(type)))
+				{
+					type = null;
+				}
 				obj = ReflectionHelper.CreateInstance(type, ((flags & ObjFlags.Enum) != 0) ? this.CreatedHandler : null, this._assem);
 				if (obj == null)
 				{
