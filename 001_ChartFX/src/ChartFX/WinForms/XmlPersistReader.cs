@@ -57,6 +57,20 @@ namespace ChartFX.WinForms {
             return null;
         }
 
+        /// <summary>
+        /// A read flagged ReadArrayElement takes its element away, so the next read of that name
+        /// finds the next element of the run instead of the same first one.
+        /// </summary>
+        object IPersistBase.Serialize(string title, object val, string type, ObjFlags flags) {
+            val = Serialize(title, val, type, flags);
+            if ((flags & ObjFlags.ReadArrayElement) != 0 && title != null) {
+                XmlNode node = (XmlNode)FindElement(title);
+                if (node != null)
+                    Node.RemoveChild(node);
+            }
+            return val;
+        }
+
         protected override string ReadValue(string title) {
             XmlNode node = Node;
             // A null title reads the text of the current node itself, as written for simple
