@@ -1,4 +1,5 @@
 using System;
+using System.Drawing;
 using System.Globalization;
 using System.IO;
 using System.Threading;
@@ -69,6 +70,61 @@ namespace ChartFX.Tests
             reader.Start(loaded, "CFX", PersFlags.None);
             ((IPersistable)loaded).Serialize(false, reader);
             Assert.Equal(0.25, loaded.MaximumCollisions);
+        }
+
+        private sealed class BarFrame : DockableFrameCore
+        {
+            public int Added;
+
+            public BarFrame() : base(null)
+            {
+            }
+
+            public override Rectangle OutsideRectangle
+            {
+                get { return Rectangle.Empty; }
+                set { }
+            }
+
+            public override void PostAdd(IDockableBar bar)
+            {
+            }
+
+            public override void Add(IDockableBar bar, bool designMode)
+            {
+                // Stops a load that keeps adding the same bar instead of running on forever.
+                Assert.True(++Added <= 2, "the load added more bars than were saved");
+                base.Add(bar, designMode);
+            }
+        }
+
+        [Fact]
+        public void XmlLoadOfAFrameRestoresEachSavedBarOnce()
+        {
+            BarFrame saved = new BarFrame();
+            LegendBox left = new LegendBox();
+            left.Dock = DockArea.Left;
+            LegendBox bottom = new LegendBox();
+            bottom.Dock = DockArea.Bottom;
+            saved.Add(left, false);
+            saved.Add(bottom, false);
+            MemoryStream stream = new MemoryStream();
+            XmlPersistWriter writer = new XmlPersistWriter(stream, CultureInfo.InvariantCulture, PersFlags.None);
+            writer.Start(saved, "CFX", PersFlags.None);
+            ((IPersistable)saved).Serialize(true, writer);
+            writer.Dispose();
+
+            BarFrame loaded = new BarFrame();
+            XmlPersistReader reader = new XmlPersistReader(new MemoryStream(stream.ToArray()), loaded, CultureInfo.InvariantCulture);
+            reader.Start(loaded, "CFX", PersFlags.None);
+            ((IPersistable)loaded).Serialize(false, reader);
+            Assert.Equal(2, loaded.Added);
+            IDockableBar[] bars = new IDockableBar[2];
+            int count = 0;
+            foreach (IDockableBar bar in loaded.Bars)
+                bars[count++] = bar;
+            Assert.Equal(DockArea.Left, bars[0].Dock);
+            Assert.Equal(DockArea.Bottom, bars[1].Dock);
         }
     }
 }
