@@ -62,5 +62,41 @@ namespace ChartFX.Tests
                 Assert.Equal(Color.Lime.ToArgb(), bitmap.GetPixel(97, 113).ToArgb());
             }
         }
+
+        private sealed class Layout : ScaleInfoBase
+        {
+            internal override int LogicalToPhysical(int value) { return value; }
+            internal override bool IsFlag(AttributesFlags flag) { return false; }
+            internal override bool IsStyle(ChartStyles style) { return false; }
+            internal override bool IsChangeAllowed(AllowChanges change) { return false; }
+            internal override Rectangle[] GetMarginsArray() { return new Rectangle[0]; }
+            internal override void ScrollDataTo(int position) { }
+        }
+
+        [Fact]
+        public void LabelOfAHiddenPreviousPointLeavesTheCurrentPointInPlace()
+        {
+            DataValues data = new DataValues(null);
+            ((IDataArrayEx)data.Y).SetSize(1, 2, true);
+            MarkPainter painter = new MarkPainter((IGraphicsEx)null);
+            painter.m_scaleInfo = new Layout();
+            painter.m_scaleInfo.m_data = data;
+            painter.m_attributesThis = new AttributesBase();
+            painter.m_attributesThis.pointLabels.visible = true;
+            painter.m_pointSign = 1;
+            painter.m_currentPoint = 1;
+            painter.PaintCurrentPointLabel(Point.Empty, true);
+            Assert.Equal(1, painter.m_currentPoint);
+        }
+
+        [Fact]
+        public void GalleryIsRemovedFromACollectionWithNoRegisteredGalleries()
+        {
+            ExtensionCollection extensions = new ExtensionCollection();
+            ChartFX.WinForms.Galleries.Line line = new ChartFX.WinForms.Galleries.Line();
+            extensions.Add(line);
+            extensions.Remove(line);
+            Assert.Equal(0, extensions.Count);
+        }
     }
 }
