@@ -3,7 +3,7 @@ using ChartFX.WinForms.Internal;
 
 namespace ChartFX.WinForms
 {
-	// Axis.8.cs reaches the axis's state under short names, and the painters call some of the axis's methods under
+	// Axis.Public.cs reaches the axis's state under short names, and the painters call some of the axis's methods under
 	// other names: these point them at the fields and methods the other parts of Axis hold.
 	public abstract partial class Axis
 	{
