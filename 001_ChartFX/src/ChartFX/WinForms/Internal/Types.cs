@@ -337,7 +337,7 @@ namespace ChartFX.WinForms.Internal
     [System.Flags]
     public enum ChartFlags
     {
-        // Of the bits 0xE0 only Persisted is used: the chart clears that group before it writes its flags (Chart.2.cs).
+        // Of the bits 0xE0 only Persisted is used: the chart clears that group before it writes its flags (Chart.Persistence.cs).
         b = 0x1,
         HasFont = 0x2,
         HasFullTrust = 0x4,
