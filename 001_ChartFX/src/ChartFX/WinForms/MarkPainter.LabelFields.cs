@@ -2,7 +2,7 @@ using System.Drawing;
 
 namespace ChartFX.WinForms
 {
-	// The point label settings of the pass as the label painting (ChartFX.WinForms.2.cs) names them.
+	// The point label settings of the pass as the label painting (MarkPainter.Labels.cs) names them.
 	sealed partial class MarkPainter
 	{
 		/// <summary>The organizer that places the point labels; null when labels are drawn where they fall.</summary>
