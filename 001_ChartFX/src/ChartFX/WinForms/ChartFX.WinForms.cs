@@ -45,7 +45,7 @@ namespace ChartFX.WinForms {
         private int position;
         private Rectangle bounds;
         private string text;
-        private c timer;
+        private SurfaceTimer timer;
         private int distance;
         private int remaining;
         private Control control;
@@ -58,8 +58,8 @@ namespace ChartFX.WinForms {
             this.ambient = ambient;
             this.random = new Random();	// random number generator
             this.Reset();
-            this.timer = new ba(new EventHandler(this.OnTimerTick), splEllips);
-            this.timer.a();
+            this.timer = new SurfaceTickTimer(new EventHandler(this.OnTimerTick), splEllips);
+            this.timer.Start();
         }
 
         private void Reset() {
@@ -167,7 +167,7 @@ namespace ChartFX.WinForms {
         /// Disposing the first banner stops and disposes every timer down the chain.
         /// </summary>
         public void Dispose() {
-            this.timer.a(1, true);
+            this.timer.Stop(1, true);
             this.timer.Dispose();
             if (this.next != null) {
                 this.next.Dispose();

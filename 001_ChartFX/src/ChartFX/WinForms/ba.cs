@@ -3,9 +3,9 @@ using System;
 namespace ChartFX.WinForms
 {
 	/// <summary>A timer that calls a handler on every tick, starting after the given interval.</summary>
-	internal sealed class ba : c
+	internal sealed class SurfaceTickTimer : SurfaceTimer
 	{
-		internal ba(EventHandler tick, int interval)
+		internal SurfaceTickTimer(EventHandler tick, int interval)
 		{
 			Interval = interval;
 			timer.Tick += tick;

@@ -4,10 +4,10 @@ using System.Windows.Forms;
 namespace ChartFX.WinForms
 {
 	/// <summary>
-	/// A timer of the chart's draw surface (the credits banner ticks with it): a() starts it,
-	/// a(reason, stop) stops it, Interval sets the time to the next tick in milliseconds.
+	/// A timer of the chart's draw surface (the credits banner ticks with it): Start() starts it,
+	/// Stop(reason, stop) stops it, Interval sets the time to the next tick in milliseconds.
 	/// </summary>
-	internal abstract class c : IDisposable
+	internal abstract class SurfaceTimer : IDisposable
 	{
 		protected readonly Timer timer = new Timer();
 
@@ -18,13 +18,13 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Starts the timer.</summary>
-		internal void a()
+		internal void Start()
 		{
 			timer.Start();
 		}
 
 		/// <summary>Stops the timer when stop is true.</summary>
-		internal void a(int reason, bool stop)
+		internal void Stop(int reason, bool stop)
 		{
 			if (stop)
 				timer.Stop();
