@@ -245,10 +245,9 @@ namespace ChartFX.WinForms
 		//
 		// Methods
 		//
-		internal Axis(bool bXAxis, bool bIndependent)
+		internal Axis(bool yAxis, bool bIndependent)
 		{
-			// The flag stored here is what later code reads as the Y-axis switch.
-			isYAxis = bXAxis;
+			isYAxis = yAxis;
 			valueFormat = new ValueFormat(Ambient);
 			this.minimumSpacing = this.labelMultiplier = 1.0;
 			styles = AxisStyles.Default;
