@@ -128,7 +128,7 @@ namespace ChartFX.WinForms
 			point.z = (int)Math.Round(z);
 		}
 
-		void IPersistable.Serialize(bool loading, IPersistBase ps)
+		void IPersistable.Serialize(bool saving, IPersistBase ps)
 		{
 			ps.Serialize("Enabled", ref enabled, false);
 			ps.Serialize("Rotated", ref rotated, false);

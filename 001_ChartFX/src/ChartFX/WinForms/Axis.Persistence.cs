@@ -272,7 +272,7 @@ namespace ChartFX.WinForms
 			labelTrimming = StringTrimming.None;
 		}
 
-		void IPersistable.Serialize(bool forceDefaults, ChartFX.WinForms.Internal.IPersistBase PB)
+		void IPersistable.Serialize(bool saving, ChartFX.WinForms.Internal.IPersistBase PB)
 		{
 			FileContents fc = (FileContents)PB.FileContents;
 			AxisStyles dv = styles;
@@ -320,7 +320,7 @@ namespace ChartFX.WinForms
 			{
 				this.labelCollection = (ILabelCollection)PB.Serialize("Labels", this.labelCollection, "LabelCollection", ObjFlags.UseIL);
 				this.keyLabelCollection = (ILabelCollection)PB.Serialize("KeyLabels", this.keyLabelCollection, "LabelCollection", ObjFlags.UseIL);
-				if(!forceDefaults)
+				if(!saving)
 				{
 					// Loaded label collections are bound to data only on the primary X axis.
 					if(this.labelCollection != null)
@@ -357,7 +357,7 @@ namespace ChartFX.WinForms
 				PB.Serialize("ScaleUnit", ref this.minimumSpacing, 1.0);
 				PB.Serialize("LabelValue", ref this.labelMultiplier, 1.0);
 				PB.Serialize("PixelsPerUnit", ref this.pixelsPerUnit, 0.0);
-				if(!forceDefaults)
+				if(!saving)
 				{
 					if(this.customSteps == null)
 					{
@@ -379,7 +379,7 @@ namespace ChartFX.WinForms
 					}
 				}
 			}
-			else if(!forceDefaults)
+			else if(!saving)
 			{
 				// When the scale block is not loaded, the Hide bit keeps the value it had before
 				// this call while other style bits keep what General loaded.
@@ -401,7 +401,7 @@ namespace ChartFX.WinForms
 			if((fc & FileContents.AxisSections) != 0)
 			{
 				this.sections = (AxisSectionCollection)PB.Serialize("Sections", this.sections, "AxisSectionCollection", ObjFlags.UseIL);
-				if(!forceDefaults)
+				if(!saving)
 				{
 					// Reattach the owner after loading, since the deserialized collection may be a
 					// new instance.
@@ -413,7 +413,7 @@ namespace ChartFX.WinForms
 			{
 				this.customGridLines = (CustomGridLineCollection)PB.Serialize("CustomGridlines", this.customGridLines, 
 					"CustomGridLineCollection", ObjFlags.UseIL); 
-				if(!forceDefaults)
+				if(!saving)
 				{
 					if(this.customGridLines != null)
 						this.customGridLines.Axis = this;

@@ -142,7 +142,7 @@ namespace ChartFX.WinForms
 			this.index = index;
 		}
 
-		void IPersistable.Serialize(bool loading, IPersistBase ps)
+		void IPersistable.Serialize(bool saving, IPersistBase ps)
 		{
 			FileContents fc = (FileContents)ps.FileContents;
 			if ((fc & FileContents.Scale) != 0)

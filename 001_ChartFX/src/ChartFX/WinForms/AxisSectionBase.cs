@@ -100,7 +100,7 @@ namespace ChartFX.WinForms
 			style = (DashStyle)ps.Serialize("Style", style, DashStyle.Solid);
 		}
 
-		void IPersistable.Serialize(bool loading, IPersistBase ps)
+		void IPersistable.Serialize(bool saving, IPersistBase ps)
 		{
 			Serialize(ps);
 		}

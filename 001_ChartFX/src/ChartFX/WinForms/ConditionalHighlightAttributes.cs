@@ -30,7 +30,7 @@ namespace ChartFX.WinForms
 		}
 
 
-		void IPersistable.Serialize(bool loading,IPersistBase ps)
+		void IPersistable.Serialize(bool saving,IPersistBase ps)
 		{
 			ps.Serialize("Series",ref _serie,-3);
 			ps.Serialize("Point",ref _point,-3);

@@ -54,12 +54,12 @@ namespace ChartFX.WinForms
 
 
 
-		void IPersistable.Serialize(bool loading,IPersistBase ps)
+		void IPersistable.Serialize(bool saving,IPersistBase ps)
 		{
 			_vArr=(double[][])ps.Serialize("Data",_vArr,(string)null,ObjFlags.NoSerializeIfNull);
 			ps.Serialize("IsXValue",ref _isXValue,false);
 			ps.Serialize("Shared",ref _shared,false);
-			if (!loading)
+			if (!saving)
 			{
 				// Counts come from the loaded jagged array; the point count is taken from the
 				// first series only.

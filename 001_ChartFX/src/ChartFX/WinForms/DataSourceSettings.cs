@@ -33,7 +33,7 @@ namespace ChartFX.WinForms
             _chart = chart;
         }
 
-        void IPersistable.Serialize(bool isLoading, IPersistBase p)
+        void IPersistable.Serialize(bool saving, IPersistBase p)
         {
             p.Serialize("LabelSeparator", ref _labelSeparator);
             _style = (DataSourceStyles) p.Serialize("Flags", (Enum) _style, (Enum) DataSourceStyles.RewindBeforeReading);

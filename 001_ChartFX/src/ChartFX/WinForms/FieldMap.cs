@@ -247,7 +247,7 @@ namespace ChartFX.WinForms {
 			this.usage=usage;
 		}
 
-		void IPersistable.Serialize(bool loading, IPersistBase st) {
+		void IPersistable.Serialize(bool saving, IPersistBase st) {
 			st.Serialize("Name",ref this.name);
 			st.Serialize("DisplayName",ref this.displayName);
 			// Usage is read and written against FieldUsage.Default.

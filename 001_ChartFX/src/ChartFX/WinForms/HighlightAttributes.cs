@@ -176,7 +176,7 @@ namespace ChartFX.WinForms
 
 		#region IPersistable interface
 
-		void IPersistable.Serialize(bool format,IPersistBase pb) {
+		void IPersistable.Serialize(bool saving,IPersistBase pb) {
 			// Transient bits are masked out before saving, and the loaded value replaces every
 			// flag, so the runtime state bits come back cleared.
 			_flags=(HighlightFlags)pb.Serialize("Flags",_flags&HighlightFlags.Persistent,HighlightFlags.Default);

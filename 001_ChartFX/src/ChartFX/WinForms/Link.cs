@@ -47,7 +47,7 @@ namespace ChartFX.WinForms
 			}
 		}
 
-		void IPersistable.Serialize(bool loading, IPersistBase ps)
+		void IPersistable.Serialize(bool saving, IPersistBase ps)
 		{
 			ps.Serialize("Url", ref url);
 		}

@@ -78,7 +78,7 @@ namespace ChartFX.WinForms
       this.index = index;
     }
 
-    void IPersistable.Serialize(bool loading, IPersistBase persist)
+    void IPersistable.Serialize(bool saving, IPersistBase persist)
     {
       FileContents contents;
       contents = (FileContents)persist.FileContents;

@@ -82,7 +82,7 @@ namespace ChartFX.WinForms
 
 		#region IPersistable Members
 
-		void IPersistable.Serialize(bool bRead, IPersistBase persist)
+		void IPersistable.Serialize(bool saving, IPersistBase persist)
 		{
 			FileContents fileContents = (FileContents)persist.FileContents;
 			if ((fileContents & FileContents.General) != 0)

@@ -47,14 +47,14 @@ namespace ChartFX.WinForms
 			}
 		}
 
-		void IPersistable.Serialize(bool fromdialog, IPersistBase pb)
+		void IPersistable.Serialize(bool saving, IPersistBase pb)
 		{
 			this.format = (AxisFormat)pb.Serialize("Format", this.format, AxisFormat.None);
 			pb.Serialize("Decimals", ref this.decimals, 0);
 
-			// Dialog round trips skip writing a generated pattern: only a user-set CustomFormat is
+			// Saving skips writing a generated pattern: only a user-set CustomFormat is
 			// persisted, otherwise an empty value is exchanged.
-			if (fromdialog && ((this.flags & ValueFormatFlags.HasCustomFormat) == 0))
+			if (saving && ((this.flags & ValueFormatFlags.HasCustomFormat) == 0))
 			{
 				string text1 = null;
 
@@ -64,7 +64,7 @@ namespace ChartFX.WinForms
 			{
 				// Loading from storage clears the old pattern first so a missing entry leaves no
 				// stale custom format behind.
-				if (!fromdialog)
+				if (!saving)
 				{
 					this.customformat = null;
 					this.flag34 = -1;
@@ -75,18 +75,18 @@ namespace ChartFX.WinForms
 
 				// A loaded non-empty pattern becomes a custom format and its ';' position is
 				// recomputed, matching the CustomFormat setter.
-				if (!fromdialog && !string.IsNullOrEmpty(this.customformat))
+				if (!saving && !string.IsNullOrEmpty(this.customformat))
 				{
 					this.flags |= ValueFormatFlags.HasCustomFormat;
 					this.flag34 = this.customformat.IndexOf(';');
 				}
 			}
 
-			this.culture.Serialize("Culture", fromdialog, pb);
+			this.culture.Serialize("Culture", saving, pb);
 
 			// After loading, a non-custom instance regenerates its pattern from the loaded Format
 			// and Decimals.
-			if (!fromdialog)
+			if (!saving)
 			{
 				this.RefreshFormat(false);
 			}

@@ -24,7 +24,7 @@ namespace ChartFX.WinForms.Galleries
 
 		#region Implementing IPersistable
 
-		void ChartFX.WinForms.Internal.IPersistable.Serialize(bool bLoading, ChartFX.WinForms.Internal.IPersistBase Data)
+		void ChartFX.WinForms.Internal.IPersistable.Serialize(bool saving, ChartFX.WinForms.Internal.IPersistBase Data)
 		{
 			Data.Serialize("HiLowClose4Series", ref m_bHLClose4Series, false);
 		}

@@ -103,7 +103,7 @@ namespace ChartFX.WinForms.Galleries
 
         #region IPersistable Members
 
-        void IPersistable.Serialize(bool isFullSerialize, IPersistBase sr)
+        void IPersistable.Serialize(bool saving, IPersistBase sr)
         {
             // Design persistence writes each option under its own name so the designer can show
             // them one by one. Other persistence stores the whole mask as one "Flags" value.
