@@ -164,7 +164,7 @@ namespace ChartFX.WinForms
 			// working instead of breaking mouse handling.
 			try
 			{
-				this.ttm.a(text);
+				this.ttm.Show(text);
 			}
 			catch (System.Security.SecurityException ) {}
 		}
@@ -173,7 +173,7 @@ namespace ChartFX.WinForms
 		{
 			try
 			{
-				this.ttm.e();
+				this.ttm.Clear();
 			}
 			catch (System.Security.SecurityException ) {}
 		}
@@ -182,7 +182,7 @@ namespace ChartFX.WinForms
 		{
 			try
 			{
-				this.ttm.b(text);
+				this.ttm.Update(text);
 			}
 			catch (System.Security.SecurityException ) {}
 		}
@@ -519,7 +519,7 @@ namespace ChartFX.WinForms
 			}
 
 			// Skip hit testing and cursor changes while the tooltip controller reports this state.
-			if (this.ttm.b())
+			if (this.ttm.MouseNotMoved())
 				return;
 
 			if (this.highlightManager != null)
@@ -934,7 +934,7 @@ namespace ChartFX.WinForms
 		protected override void OnMouseEnter(EventArgs e)
 		{
 			base.OnMouseEnter (e);
-			ttm.a(this, this);
+			ttm.MouseEntered(this, this);
 			if (this.highlightManager != null)
 				this.highlightManager.OnMouseEnter(this);
 			this.core.OnMouseEnter(e);
@@ -945,7 +945,7 @@ namespace ChartFX.WinForms
 			base.OnMouseLeave (e);
 			if (this.mouseTracker == null) // prevent losing mouse capture while D&D
 			{
-				ttm.c();
+				ttm.MouseLeft();
 				if (this.highlightManager != null)
 					this.highlightManager.OnMouseLeave(this);
 			}
@@ -972,7 +972,7 @@ namespace ChartFX.WinForms
 		protected override void OnHandleDestroyed(EventArgs e)
 		{
 			base.OnHandleDestroyed(e);
-			ttm.a();
+			ttm.WindowDestroyed();
 			if (this.creditsBanner != null)
 			{
 				this.creditsBanner.Dispose();

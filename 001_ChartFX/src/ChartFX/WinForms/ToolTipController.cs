@@ -25,21 +25,21 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Shows text as the tip of the control.</summary>
-		internal void a(string text)
+		internal void Show(string text)
 		{
 			this.text = text;
 			toolTip.SetToolTip(control, text);
 		}
 
 		/// <summary>Changes the tip's text, if it is another.</summary>
-		internal void b(string text)
+		internal void Update(string text)
 		{
 			if (this.text != text)
-				a(text);
+				Show(text);
 		}
 
 		/// <summary>Takes the tip away.</summary>
-		internal void e()
+		internal void Clear()
 		{
 			text = null;
 			toolTip.SetToolTip(control, null);
@@ -49,7 +49,7 @@ namespace ChartFX.WinForms
 		/// True when the mouse has not moved since the last call: the move was only caused by the
 		/// tip appearing or going, and needs no hit test.
 		/// </summary>
-		internal bool b()
+		internal bool MouseNotMoved()
 		{
 			Point position = Control.MousePosition;
 			bool same = position == lastPosition;
@@ -58,20 +58,20 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>The mouse entered the control.</summary>
-		internal void a(Control control, Control owner)
+		internal void MouseEntered(Control control, Control owner)
 		{
 			this.control = control;
 			lastPosition = Control.MousePosition;
 		}
 
 		/// <summary>The mouse left the control.</summary>
-		internal void c()
+		internal void MouseLeft()
 		{
 			toolTip.Hide(control);
 		}
 
 		/// <summary>The control's window is going away.</summary>
-		internal void a()
+		internal void WindowDestroyed()
 		{
 			toolTip.RemoveAll();
 			text = null;
