@@ -188,13 +188,13 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Shows the value of a point being dragged in the tooltip.</summary>
-		internal void b(string text)
+		internal void ShowDragValue(string text)
 		{
 			UpdateToolTip(text);
 		}
 
 		/// <summary>Takes the drag value off the tooltip once the drag ends.</summary>
-		internal void m()
+		internal void ClearDragValue()
 		{
 			ClearToolTip();
 		}

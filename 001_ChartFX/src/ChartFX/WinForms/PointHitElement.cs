@@ -247,7 +247,7 @@ namespace ChartFX.WinForms
 					}
 					else
 						sUpdate = axisY.ak().FormatNumber(pixelVOrg);
-					m_chart.DrawWindow.b(sUpdate);
+					m_chart.DrawWindow.ShowDragValue(sUpdate);
 				}
 
 				if (si.m_bUseXData)
@@ -266,7 +266,7 @@ namespace ChartFX.WinForms
 			if (si.IsStyle(ChartStyles.ToolTips))
 			{
 				// restore former tooltip
-				m_chart.DrawWindow.m();
+				m_chart.DrawWindow.ClearDragValue();
 			}
 			m_chart.AllSeries.PointLabelOrganizer.ResumeAutoArrange();
 		}
