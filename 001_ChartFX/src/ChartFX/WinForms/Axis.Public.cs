@@ -50,19 +50,19 @@ namespace ChartFX.WinForms {
     [RefreshProperties(RefreshProperties.All), NotifyParentProperty(true), TypeConverter(typeof(Internal.MinMaxConverter))]
     public double Max {
       get {
-        return li;
+        return dataMax;
       }
       set {
-        li = value;
+        dataMax = value;
         // An invalid value stores Double.MinValue and turns AutoScale back on. A valid value is
         // kept and turns AutoScale off, so setting Max pins the top of the scale.
         if (!IsValidValue(value)) {
-          li = Double.MinValue;
-          lg |= AxisStyles.AutoScale;
+          dataMax = Double.MinValue;
+          styles |= AxisStyles.AutoScale;
         }
         else {
-          li = value;
-          lg &= ~AxisStyles.AutoScale;
+          dataMax = value;
+          styles &= ~AxisStyles.AutoScale;
           // This repaint happens only at design time. Label invalidation below always happens.
           if (Ambient != null && Ambient.DesignMode)
             Repaint(RepaintFlags.DATA_INTERNAL);
@@ -75,17 +75,17 @@ namespace ChartFX.WinForms {
     [DefaultValue(true), NotifyParentProperty(true)]
     public bool Visible {
       get {
-        return (lg & AxisStyles.Hide) == 0;
+        return (styles & AxisStyles.Hide) == 0;
       }
       set {
         SetStyle(AxisStyles.Hide, !value);
-        Repaint(lf | RepaintFlags.REINIT_PAINTER);
+        Repaint(repaintFlags | RepaintFlags.REINIT_PAINTER);
       }
     }
 
     [NotifyParentProperty(true), EldevexDescription("Axis.LabelsFormat"), DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
     public ValueFormat LabelsFormat {
-      get { return ma; }
+      get { return valueFormat; }
     }
 
     [EldevexDescription("Axis.Title"), NotifyParentProperty(true), TypeConverter(typeof(ExpandableObjectConverter)), DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
@@ -93,19 +93,19 @@ namespace ChartFX.WinForms {
       get {
         // The Title is created on first read. It is linked to an owner and ambient only when
         // Ambient is already set.
-        if (ar == null) {
-          ar = new Title();
+        if (axisTitle == null) {
+          axisTitle = new Title();
           if (Ambient != null) {
             ApplyTitleDock(Ambient.ScaleInfo);
-            AmbientUtils.SetAmbient(ar, Ambient);
-            ar.Owner = this;
-            Repaint(RepaintFlags.TITLES | lf);
+            AmbientUtils.SetAmbient(axisTitle, Ambient);
+            axisTitle.Owner = this;
+            Repaint(RepaintFlags.TITLES | repaintFlags);
           }
         }
-        return ar;
+        return axisTitle;
       }
       set {
-        ar = value;
+        axisTitle = value;
         Repaint(RepaintFlags.REINIT_PAINTER);
       }
     }
@@ -122,9 +122,9 @@ namespace ChartFX.WinForms {
 
     [NotifyParentProperty(true), EldevexDescription("Axis.Position")]
     public AxisPosition Position {
-      get { return lc; }
+      get { return axisPosition; }
       set {
-        lc = value;
+        axisPosition = value;
         Repaint(RepaintFlags.ALL);
       }
     }
@@ -137,7 +137,7 @@ namespace ChartFX.WinForms {
     public int DistanceToPixel(double distance) {
       // Adding 0.5 before the cast rounds to the nearest pixel only for non-negative results,
       // since the cast truncates toward zero: 2.6 gives 3, but -2.6 gives -2.
-      return (int)(ValueToLog(distance) * ln + 0.5);
+      return (int)(ValueToLog(distance) * pixelsPerUnit + 0.5);
     }
 
     public int ValueToPixel(double value) {
@@ -149,32 +149,32 @@ namespace ChartFX.WinForms {
     }
 
     public void ResetScale() {
-      lh = double.MaxValue;
-      li = double.MinValue;
-      lg |= AxisStyles.AutoScale;
-      Repaint(RepaintFlags.REINIT_PAINTER | lf);
+      minValue = double.MaxValue;
+      dataMax = double.MinValue;
+      styles |= AxisStyles.AutoScale;
+      Repaint(RepaintFlags.REINIT_PAINTER | repaintFlags);
     }
 
     public void AdjustScale() {
-      lg |= AxisStyles.AutoScale;
-      // Double.MaxValue is what ResetScale leaves in lh. In that case AutoScale is still set, but
+      styles |= AxisStyles.AutoScale;
+      // Double.MaxValue is what ResetScale leaves in minValue. In that case AutoScale is still set, but
       // nothing else is adjusted or repainted.
-      if (lh == double.MaxValue)
+      if (minValue == double.MaxValue)
         return;
 
-      // The condition is worked out once so that the same call runs after lq.a as before it, even
-      // though lq.a may change lh and li.
-      bool inv = lh > li || (lg & AxisStyles.Inverted) != 0;
+      // The condition is worked out once so that the same call runs after cachedScaleData.a as before it, even
+      // though cachedScaleData.a may change minValue and dataMax.
+      bool inv = minValue > dataMax || (styles & AxisStyles.Inverted) != 0;
       if (inv)
-        ChartUtilities.a(ref lh, ref li);
+        ChartUtilities.a(ref minValue, ref dataMax);
 
       CacheScaleData(Ambient.ScaleInfo);
 
-      lq.a(ref lh, ref li);
+      cachedScaleData.a(ref minValue, ref dataMax);
 
       if (inv)
-        ChartUtilities.a(ref lh, ref li);
-      Repaint(lf | RepaintFlags.REINIT_PAINTER);
+        ChartUtilities.a(ref minValue, ref dataMax);
+      Repaint(repaintFlags | RepaintFlags.REINIT_PAINTER);
 
     }
     #endregion methods
@@ -187,19 +187,19 @@ namespace ChartFX.WinForms {
     public bool ShouldSerializeMin() {
       // Min is written only for a fixed scale that has not been left at the value ResetScale
       // stores.
-      return (lg & AxisStyles.AutoScale) == 0 && lh != double.MaxValue;
+      return (styles & AxisStyles.AutoScale) == 0 && minValue != double.MaxValue;
     }
 
     [EditorBrowsable(EditorBrowsableState.Never)]
     public bool ShouldSerializeMax() {
-      return (lg & AxisStyles.AutoScale) == 0 && li != double.MinValue;
+      return (styles & AxisStyles.AutoScale) == 0 && dataMax != double.MinValue;
     }
 
     [EditorBrowsable(EditorBrowsableState.Never)]
     public bool ShouldSerializePosition() {
       // Position is written when it differs from its default. The default is Near for the first
       // axis and not Near for every other axis.
-      return IsFirstAxis() == (lc != AxisPosition.Near);
+      return IsFirstAxis() == (axisPosition != AxisPosition.Near);
     }
     #endregion Serialization
 
