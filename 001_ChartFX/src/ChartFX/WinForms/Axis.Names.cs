@@ -3,15 +3,9 @@ using ChartFX.WinForms.Internal;
 
 namespace ChartFX.WinForms
 {
-	// The painters call some of the axis's methods under other names: these point them at the methods the other
-	// parts of Axis hold.
+	// The painters read the axis's pane through a property.
 	public abstract partial class Axis
 	{
-		internal void GetScaleLimits(out double min, out double max, bool scaled) { GetScaledRange(out min, out max, scaled); }
-		internal void GetScaleRange(out double min, out double max, bool scaled) { GetScaledRange(out min, out max, scaled); }
-		internal void GetMinMax(out double min, out double max, bool scaled) { GetScaledRange(out min, out max, scaled); }
-		internal ValueFormat GetValueFormat() { return GetActiveFormat(); }
-		internal ValueFormat ak() { return GetActiveFormat(); }
 		internal Pane Pane { get { return GetPane(); } }
 
 		object IUIObject.GetValue(UIValue value)

@@ -11,8 +11,8 @@ namespace ChartFX.WinForms
 			{
 				// Both axes are read before the zero baseline is chosen, since the baseline
 				// depends on the current Y data range.
-				m_axisY.GetMinMax(out m_minY, out m_maxY, true);
-				m_axisX.GetMinMax(out m_minX, out m_maxX, true);
+				m_axisY.GetScaledRange(out m_minY, out m_maxY, true);
+				m_axisX.GetScaledRange(out m_minX, out m_maxX, true);
 				double minRange = m_axisY.Min;
 				double maxRange = m_axisY.Max;
 				if (minRange > maxRange)

@@ -275,7 +275,7 @@ namespace ChartFX.WinForms
 
 			// Scale limits are read after the layout so the clamping in ComputeStackedValue uses
 			// the limits for this cell.
-			m_axisY.GetScaleLimits(out m_minY, out m_maxY, true);
+			m_axisY.GetScaledRange(out m_minY, out m_maxY, true);
 			// The vertical margin is returned so the caller can fit the series title into the
 			// space above the cell.
 			return margin;
@@ -285,7 +285,7 @@ namespace ChartFX.WinForms
 		{
 			info = default(PercLabelInfo);
 			info.m_sb = new StringBuilder(128);
-			info.m_sFormat = "f" + m_axisY.GetValueFormat().Decimals;
+			info.m_sFormat = "f" + m_axisY.GetActiveFormat().Decimals;
 			info.m_pLabel = m_axisX.GetLabels();
 			info.m_nLabelCount = info.m_pLabel.Count;
 			SetupPointLabels(true);
@@ -338,7 +338,7 @@ namespace ChartFX.WinForms
 				}
 				else if (m_scaleInfo.m_data.X.HasData && m_scaleInfo.m_data.X.Shared)
 				{
-					sb.Append(m_axisX.GetValueFormat().FormatNumber(m_scaleInfo.m_data.X[point]));
+					sb.Append(m_axisX.GetActiveFormat().FormatNumber(m_scaleInfo.m_data.X[point]));
 				}
 			}
 

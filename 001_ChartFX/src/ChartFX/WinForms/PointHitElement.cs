@@ -240,13 +240,13 @@ namespace ChartFX.WinForms
 					string sUpdate;
 					if (si.m_bUseXData)
 					{
-						string strX = axisX.ak().FormatNumber(pixelValue);
+						string strX = axisX.GetActiveFormat().FormatNumber(pixelValue);
 						// use correct number of digits for Y value
-						string strY = axisY.ak().FormatNumber(pixelVOrg - dY);
+						string strY = axisY.GetActiveFormat().FormatNumber(pixelVOrg - dY);
 						sUpdate = String.Format(culture, "{0},{1}", strX, strY);
 					}
 					else
-						sUpdate = axisY.ak().FormatNumber(pixelVOrg);
+						sUpdate = axisY.GetActiveFormat().FormatNumber(pixelVOrg);
 					m_chart.DrawWindow.ShowDragValue(sUpdate);
 				}
 

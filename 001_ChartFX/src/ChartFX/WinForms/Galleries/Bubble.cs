@@ -98,7 +98,7 @@ namespace ChartFX.WinForms.Galleries {
 
 			int nPaneSize = System.Math.Min(pmb.m_rcThisPane.Width, pmb.m_rcThisPane.Height);
 			double dMin, dMax;
-			axisY.GetScaleRange(out dMin, out dMax, true);
+			axisY.GetScaledRange(out dMin, out dMax, true);
 			// The size is the value's fraction of the axis range times MaximumBubbleSize percent
 			// of half the smaller pane side. For example, a 400 px pane with a size of 20 and a
 			// value at mid-range gives 0.5 × 40 = 20 px. A zero-width axis range divides by zero.
