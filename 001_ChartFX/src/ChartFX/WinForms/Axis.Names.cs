@@ -23,15 +23,6 @@ namespace ChartFX.WinForms
 		}
 	}
 
-	// The painter and the panes ask the axes to paint, collect, rescale and hit-test under the short name.
-	public abstract partial class AxisCollection
-	{
-		internal void a(ScaleInfoBase scaleInfo, IGraphicsEx g, RepaintFlags repaint, ref Rectangle bounds) { PaintAxes(scaleInfo, g, repaint, ref bounds); }
-		internal AxisPaint a(MarkPainter painter, Rectangle[] bounds, AxisPaint paint) { return CollectPaint(painter, bounds, paint); }
-		internal void a(MarkPainter painter) { UpdateScale(painter); }
-		internal IUIObject a(MarkPainter painter, Rectangle[] bounds, int mouseX, int mouseY, bool byCharts) { return FindUIObject(painter, bounds, mouseX, mouseY, byCharts); }
-	}
-
 	/// <summary>The X axes of the chart; the first is the main X axis.</summary>
 	public sealed class AxisXCollection : AxisCollection
 	{

@@ -94,7 +94,7 @@ namespace ChartFX.WinForms
 				// The plot area so far lets the axes measure their labels against it.
 				m_rcChart = plot;
 				Rectangle inner = plot;
-				chart.AxesX.a(this, gx, RepaintFlags.AllScales, ref inner);
+				chart.AxesX.PaintAxes(this, gx, RepaintFlags.AllScales, ref inner);
 				// Panes stand one after the other along the Y axes, so each side takes the room of
 				// the widest pane's axes there.
 				Rectangle afterX = inner;

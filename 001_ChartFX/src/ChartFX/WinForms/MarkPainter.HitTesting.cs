@@ -128,7 +128,7 @@ namespace ChartFX.WinForms
 
 			if(detectAxes && !IsStyle(ChartStyles.OnlyChart))
 			{
-				ui_object=this.ud.AxesX.a(this,ma_margins,x,y,false);
+				ui_object=this.ud.AxesX.FindUIObject(this,ma_margins,x,y,false);
 				if(null!=ui_object)
 					return ui_object;
 
@@ -156,7 +156,7 @@ namespace ChartFX.WinForms
 			if(!detectAxes || IsStyle(ChartStyles.OnlyChart))
 				return null;
 
-			ui_object=this.ud.AxesX.a(this,ma_margins,x,y,true);
+			ui_object=this.ud.AxesX.FindUIObject(this,ma_margins,x,y,true);
 			if(null!=ui_object)
 				return ui_object;
 			

@@ -355,7 +355,7 @@ namespace ChartFX.WinForms
 			if (bAxisGallery && !IsStyle(ChartStyles.OnlyChart))
 			{
 				this.ud.Panes.a(this, this.ud.PlotAreaBackground, !this.uj);
-				this.ud.AxesX.a(this);
+				this.ud.AxesX.UpdateScale(this);
 
 				AxisPaint apPanes = this.uj ? AxisPaintPlain : AxisPaintDefault;
 				AxisPaint apAxes = AxisPaint.Axis | AxisPaint.Grid | AxisPaint.Labels | AxisPaint.Title | AxisPaint.CustomGrid | AxisPaint.Before;
@@ -376,7 +376,7 @@ namespace ChartFX.WinForms
 					apAxes &= ~AxisPaintMaskB;
 				}
 				ap = this.ud.Panes.a(this, pra, apPanes);
-				ap |= this.ud.AxesX.a(this, pra, apAxes);
+				ap |= this.ud.AxesX.CollectPaint(this, pra, apAxes);
 
 				if (bShow3D && IsFlag(AttributesFlags.Cluster))
 					this.DrawDepthLabels();
@@ -402,7 +402,7 @@ namespace ChartFX.WinForms
 				if ((before & AxisPaint.After) != 0)
 				{
 					Rectangle[] pra = this.m_scaleInfo.GetMarginsArray();
-					this.ud.AxesX.a(this, pra, before);
+					this.ud.AxesX.CollectPaint(this, pra, before);
 					// Contour charts repaint no pane parts in the after pass.
 					this.ud.Panes.a(this, pra, this.uj ? AxisPaint.None : before);
 				}

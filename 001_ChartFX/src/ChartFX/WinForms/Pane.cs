@@ -154,7 +154,7 @@ namespace ChartFX.WinForms
       if (!this.visible)
         return;
 
-      this.axes.a(scaleInfo, gx, flags, ref bounds);
+      this.axes.PaintAxes(scaleInfo, gx, flags, ref bounds);
     }
     
     internal void PaintAxisRange(ScaleInfoBase scaleInfo, IGraphicsEx gx, int start, int end)
@@ -175,7 +175,7 @@ namespace ChartFX.WinForms
       if ((axisPaint & AxisPaint.Before) != 0)
         this.DrawTitle(painter);
 
-      axisPaint = this.axes.a(painter, clipRects, axisPaint);
+      axisPaint = this.axes.CollectPaint(painter, clipRects, axisPaint);
 
       return axisPaint;
     }
@@ -191,7 +191,7 @@ namespace ChartFX.WinForms
         this.PaintFlatBackground(painter, adornment);
 
       if (paintAxes)
-        ((AxisCollection)this.axes).a(painter);
+        ((AxisCollection)this.axes).UpdateScale(painter);
     }
     
     private void PaintFlatBackground(PaintMarkBase painter, IAdornment adornment)
@@ -515,7 +515,7 @@ namespace ChartFX.WinForms
 
       // Axes are tested first, then the inner area, then the title. A hit on an axis takes
       // priority over a hit on the pane below it.
-      hit = this.axes.a(painter, clipRects, x, y, skipInside);
+      hit = this.axes.FindUIObject(painter, clipRects, x, y, skipInside);
 
       if (hit != null)
         return hit;
