@@ -32,7 +32,7 @@ namespace ChartFX.WinForms.Internal.UI
 			#region UI Editor controls
 			// The page array fixes the tab count, and pageLoaded is sized to match. The two are
 			// indexed in parallel by tab index.
-			pages= pageProvider.a(this);
+			pages= pageProvider.CreatePages(this);
 			pageLoaded= new bool[pages.Length];
 			this.chartObject= chartObject;
 			this.uiObject= uiObject;
@@ -40,7 +40,7 @@ namespace ChartFX.WinForms.Internal.UI
 			// Lazy loading in OnTabSelected still happens only once per page.
 			foreach (OptionsPage uiPage in pages) {
 				tabPages.Controls.Add(uiPage);
-				uiPage.a(this.chartObject,this.uiObject,this);
+				uiPage.LoadPage(this.chartObject,this.uiObject,this);
 			}
 			#endregion
 			// This is marked loaded before SelectedIndex is set, so the SelectedIndexChanged
@@ -130,7 +130,7 @@ namespace ChartFX.WinForms.Internal.UI
 			int currentTab= tabPages.SelectedIndex;
 			if (pageLoaded[currentTab] == false) {
 				pageLoaded[currentTab]= true;
-				pages[currentTab].a(chartObject,uiObject,this);
+				pages[currentTab].LoadPage(chartObject,uiObject,this);
 			}
 		}
 		#endregion
@@ -584,12 +584,12 @@ namespace ChartFX.WinForms.Internal.UI
 		{
 			for (int i= 0, to= pages.Length; i < to; ++i)
 				if (pageLoaded[i])
-					if (!pages[i].a())
+					if (!pages[i].CanSave())
 						return false;
 			// This pass runs only after every loaded page has passed validation.
 			for (int i= 0, to= pages.Length; i < to; ++i)
 				if (pageLoaded[i])
-					pages[i].b();
+					pages[i].SaveChanges();
 			Chart chart= chartObject as Chart;
 			if (chart != null) {
 				CommandUIEventArgs commandArgs= new CommandUIEventArgs(ChartSubCommand.cmdSelectObject,(IHitTestElement)uiObject);

@@ -36,20 +36,20 @@ namespace ChartFX.WinForms.Internal.UI
 		}
 
 		/// <summary>Loads the page: a chart page takes the chart, a series page the series picked on it.</summary>
-		internal void a(object chartObject, IUIObject uiObject, OptionsDialog dialog)
+		internal void LoadPage(object chartObject, IUIObject uiObject, OptionsDialog dialog)
 		{
 			SetChart(chartObject, uiObject, dialog);
 			LoadSeries(chartObject, uiObject, dialog);
 		}
 
 		/// <summary>True when the page's changes may be saved.</summary>
-		internal bool a()
+		internal bool CanSave()
 		{
 			return AllowsEdit() && CanApply();
 		}
 
 		/// <summary>Saves the page's changes.</summary>
-		internal void b()
+		internal void SaveChanges()
 		{
 			ApplyChanges();
 			ApplyToSeries();
