@@ -194,7 +194,7 @@ namespace ChartFX.WinForms
 			smoothing = (SmoothFlags)11;
 			// Both fields start out pointing at the same DataValues instance.
 			activeDataValues = dataStore = new DataValues (this);
-			chartLayout.k ();
+			chartLayout.TakeData ();
 			axesStyle = AxesStyle.FlatFrame;
 			chartFont = null;
 			highlightAttributes = new HighlightAttributes (this);
@@ -478,7 +478,7 @@ namespace ChartFX.WinForms
 				{
 					chartLayout.m_rcChart.bottom = chartLayout.m_rcChart.top + extent;
 				}
-				chartLayout.i ();
+				chartLayout.LayOutAxesAgain ();
 			}
 			painter.m_wPaintBar = paint;
 			painter.m_gx = gx;
@@ -520,7 +520,7 @@ namespace ChartFX.WinForms
 				{
 					rect = GetClientRectangle ();
 				}
-				chartLayout.a (gx, printing, ref rect);
+				chartLayout.LayOut (gx, printing, ref rect);
 			}
 			if (disposeGraphics)
 			{

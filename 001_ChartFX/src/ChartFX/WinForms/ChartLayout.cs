@@ -45,7 +45,7 @@ namespace ChartFX.WinForms
 		/// Takes the chart's data (once it has its data store): the data shown (compacted when the
 		/// store is) and the store itself; and asks for a full layout.
 		/// </summary>
-		internal void k()
+		internal void TakeData()
 		{
 			IDualData data = chart;
 			m_data = data.Data;
@@ -56,7 +56,7 @@ namespace ChartFX.WinForms
 		/// <summary>The chart loaded other data: the layout takes it and starts again from its first point.</summary>
 		internal void Reset()
 		{
-			k();
+			TakeData();
 			m_nScrollPos = 0;
 		}
 
@@ -71,7 +71,7 @@ namespace ChartFX.WinForms
 		/// Lays the chart out in rect, the space the docked bars leave: the plot area (m_rcChart) within
 		/// it, the panes and every axis.
 		/// </summary>
-		internal void a(IGraphicsEx gx, bool printing, ref Rectangle rect)
+		internal void LayOut(IGraphicsEx gx, bool printing, ref Rectangle rect)
 		{
 			IsPrinting = printing;
 			if (gx != null && gx.Graphics != null)
@@ -131,7 +131,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Lays the panes and axes out again in the present plot area (m_rcChart).</summary>
-		internal void i()
+		internal void LayOutAxesAgain()
 		{
 			using (Bitmap bitmap = new Bitmap(1, 1))
 			using (Graphics graphics = Graphics.FromImage(bitmap))
