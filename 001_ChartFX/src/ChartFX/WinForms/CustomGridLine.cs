@@ -109,11 +109,11 @@ namespace ChartFX.WinForms
 				// false.
 				if((info.Flags & PersFlags.Flags) != 0)
 				{
-					style = (CustomGridLineStyles)(int)ChartUtilities.a( info, "ShowText",
+					style = (CustomGridLineStyles)(int)ChartUtilities.SerializeFlag( info, "ShowText",
 						(uint)(int)style, (uint)CustomGridLineStyles.HideText, true, false);
-					style = (CustomGridLineStyles)(int)ChartUtilities.a( info, "ShowLine",
+					style = (CustomGridLineStyles)(int)ChartUtilities.SerializeFlag( info, "ShowLine",
 						(uint)(int)style, (uint)CustomGridLineStyles.HideLine, true, false);
-					style = (CustomGridLineStyles)(int)ChartUtilities.a( info, "OutsideText",
+					style = (CustomGridLineStyles)(int)ChartUtilities.SerializeFlag( info, "OutsideText",
 						(uint)(int)style, (uint)CustomGridLineStyles.OutsideText, false, true);
 				}
 

@@ -100,17 +100,17 @@ namespace ChartFX.WinForms
 				if ( ( (int)persist.Flags & 2) != 0)
 				{
 					uint num2 = (uint)this.attributes.flags;
-					num2 = ChartUtilities.a( persist, "Horizontal", num2, 512u, false, true);
-					num2 = ChartUtilities.a( persist, "MultipleColors", num2, 65536u, false, true);
+					num2 = ChartUtilities.SerializeFlag( persist, "Horizontal", num2, 512u, false, true);
+					num2 = ChartUtilities.SerializeFlag( persist, "MultipleColors", num2, 65536u, false, true);
 					if ( persist.OpenElement( "Border"))
 					{
 						persist.Serialize( "Width", ref this.attributes.border.width, (short)1);
 						persist.Serialize( "Color", ref this.attributes.border.color);
 						this.attributes.border.dashStyle = (DashStyle)persist.Serialize( "Style", this.attributes.border.dashStyle, DashStyle.Solid);
 						this.attributes.borderEffect = (BorderEffect)persist.Serialize( "Effect", this.attributes.borderEffect, BorderEffect.Dark);
-						num2 = ChartUtilities.a( persist, "Visible", num2, 67108864u, true, false);
-						num2 = ChartUtilities.a( persist, "UseForLines", num2, 1u, false, true);
-						num2 = ChartUtilities.a( persist, "BetweenSegments", num2, 33554432u, false, true);
+						num2 = ChartUtilities.SerializeFlag( persist, "Visible", num2, 67108864u, true, false);
+						num2 = ChartUtilities.SerializeFlag( persist, "UseForLines", num2, 1u, false, true);
+						num2 = ChartUtilities.SerializeFlag( persist, "BetweenSegments", num2, 33554432u, false, true);
 						persist.CloseElement();
 					}
 					if ( persist.OpenElement( "Line"))

@@ -96,8 +96,8 @@ namespace ChartFX.WinForms
 				// Otherwise the whole enum is read as one value whose default is PlotAreaOnly.
 				if (((int) persist.Flags & 2) != 0)
 				{
-					m_eFlags = (TitleFlags)(int) ChartUtilities.a(persist, "PlotAreaOnly", (uint) m_eFlags, 1u, true, true);
-					m_eFlags = (TitleFlags)(int) ChartUtilities.a(persist, "RichText", (uint) m_eFlags, (uint) TitleFlags.RichText, false, true);
+					m_eFlags = (TitleFlags)(int) ChartUtilities.SerializeFlag(persist, "PlotAreaOnly", (uint) m_eFlags, 1u, true, true);
+					m_eFlags = (TitleFlags)(int) ChartUtilities.SerializeFlag(persist, "RichText", (uint) m_eFlags, (uint) TitleFlags.RichText, false, true);
 				}
 				else
 					m_eFlags = (TitleFlags) persist.Serialize("Flags", (System.Enum) m_eFlags, (System.Enum) TitleFlags.PlotAreaOnly);

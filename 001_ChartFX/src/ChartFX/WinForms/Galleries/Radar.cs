@@ -34,12 +34,12 @@ namespace ChartFX.WinForms.Galleries
 				uint n = (uint) m_Attributes;
 				// Each flag is saved only when it differs from the default given here, which must
 				// match the property's DefaultValue.
-				n = ChartUtilities.Serialize( ar, "ShowLines",		n, (uint) RadarOptions.ShowLines,	true,			true	);
-				n = ChartUtilities.Serialize( ar, "FillArea",		n, (uint) RadarOptions.FillArea,	false,			true	);
-				n = ChartUtilities.Serialize( ar, "Circular",		n, (uint) RadarOptions.Circular,	false,			true	);
-				n = ChartUtilities.Serialize( ar, "Closed",			n, (uint) RadarOptions.Closed,		true,			true	);
-				n = ChartUtilities.Serialize( ar, "Clockwise",		n, (uint) RadarOptions.Clockwise,	true,			true	);
-				n = ChartUtilities.Serialize( ar, "Shadows",		n, (uint) RadarOptions.Shadows,		false,			true	);
+				n = ChartUtilities.SerializeFlag( ar, "ShowLines",		n, (uint) RadarOptions.ShowLines,	true,			true	);
+				n = ChartUtilities.SerializeFlag( ar, "FillArea",		n, (uint) RadarOptions.FillArea,	false,			true	);
+				n = ChartUtilities.SerializeFlag( ar, "Circular",		n, (uint) RadarOptions.Circular,	false,			true	);
+				n = ChartUtilities.SerializeFlag( ar, "Closed",			n, (uint) RadarOptions.Closed,		true,			true	);
+				n = ChartUtilities.SerializeFlag( ar, "Clockwise",		n, (uint) RadarOptions.Clockwise,	true,			true	);
+				n = ChartUtilities.SerializeFlag( ar, "Shadows",		n, (uint) RadarOptions.Shadows,		false,			true	);
 				m_Attributes = (RadarOptions) n;
 			}
 			else {

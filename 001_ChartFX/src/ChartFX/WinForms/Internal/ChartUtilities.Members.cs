@@ -30,11 +30,6 @@ namespace ChartFX.WinForms
 			return SerializeFlag(ps, name, flags, (uint)flag, defaultValue, positive);
 		}
 
-		public static uint Serialize(IPersistBase ps, string name, uint flags, uint flag, bool defaultValue, bool positive)
-		{
-			return SerializeFlag(ps, name, flags, flag, defaultValue, positive);
-		}
-
 		// --- arithmetic ---
 
 		public static void Swap<T>(ref T a, ref T b)
@@ -222,11 +217,6 @@ namespace ChartFX.WinForms
 		public static Font a(Font font, ref bool ok)
 		{
 			return ChooseFont(font, ref ok);
-		}
-
-		public static uint a(IPersistBase ps, string name, uint flags, uint flag, bool defaultValue, bool positive)
-		{
-			return SerializeFlag(ps, name, flags, flag, defaultValue, positive);
 		}
 
 		public static double DateToValue(DateTime date)
