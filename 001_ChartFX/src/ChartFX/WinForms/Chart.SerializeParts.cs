@@ -185,15 +185,15 @@ namespace ChartFX.WinForms
                 else
                 {
                     IAdornment border = (IAdornment) persist.Serialize("Border", this.frame.Border, null, ObjFlags.Polymorphic);
-                    // If a load returns no border, the current border is cleared only when bit 1
-                    // of the persist flags is unset; otherwise the existing border is kept. The
+                    // If a load returns no border, the current border is cleared only when Merge
+                    // is not among the persist flags; otherwise the existing border is kept. The
                     // same rule applies to the background.
-                    if ((border != null) || ((((int) persist.Flags) & 1) == 0))
+                    if ((border != null) || ((persist.Flags & PersFlags.Merge) == 0))
                     {
                         this.frame.Border = border;
                     }
                     border = (IAdornment) persist.Serialize("Background", this.frame.Background, null, ObjFlags.Polymorphic);
-                    if ((border != null) || ((((int) persist.Flags) & 1) == 0))
+                    if ((border != null) || ((persist.Flags & PersFlags.Merge) == 0))
                     {
                         this.frame.Background = border;
                     }

@@ -94,23 +94,23 @@ namespace ChartFX.WinForms
 
 			if ( ( fileContents & FileContents.ColorsAndStyles) != 0)
 			{
-				// When persist flag bit 2 is set, each setting is read or written as a named
+				// When the persist flags include Flags, each setting is read or written as a named
 				// element. Otherwise flags, border and line go out as one compact block. Both
 				// directions must visit the items in the same order.
-				if ( ( (int)persist.Flags & 2) != 0)
+				if ( ( persist.Flags & PersFlags.Flags) != 0)
 				{
 					uint num2 = (uint)this.attributes.flags;
-					num2 = ChartUtilities.SerializeFlag( persist, "Horizontal", num2, 512u, false, true);
-					num2 = ChartUtilities.SerializeFlag( persist, "MultipleColors", num2, 65536u, false, true);
+					num2 = ChartUtilities.SerializeFlag( persist, "Horizontal", num2, (uint)AttributesFlags.Horizontal, false, true);
+					num2 = ChartUtilities.SerializeFlag( persist, "MultipleColors", num2, (uint)AttributesFlags.EachBar, false, true);
 					if ( persist.OpenElement( "Border"))
 					{
 						persist.Serialize( "Width", ref this.attributes.border.width, (short)1);
 						persist.Serialize( "Color", ref this.attributes.border.color);
 						this.attributes.border.dashStyle = (DashStyle)persist.Serialize( "Style", this.attributes.border.dashStyle, DashStyle.Solid);
 						this.attributes.borderEffect = (BorderEffect)persist.Serialize( "Effect", this.attributes.borderEffect, BorderEffect.Dark);
-						num2 = ChartUtilities.SerializeFlag( persist, "Visible", num2, 67108864u, true, false);
-						num2 = ChartUtilities.SerializeFlag( persist, "UseForLines", num2, 1u, false, true);
-						num2 = ChartUtilities.SerializeFlag( persist, "BetweenSegments", num2, 33554432u, false, true);
+						num2 = ChartUtilities.SerializeFlag( persist, "Visible", num2, (uint)AttributesFlags.NoBorders, true, false);
+						num2 = ChartUtilities.SerializeFlag( persist, "UseForLines", num2, (uint)AttributesFlags.UseBorderForLines, false, true);
+						num2 = ChartUtilities.SerializeFlag( persist, "BetweenSegments", num2, (uint)AttributesFlags.InternalBorder, false, true);
 						persist.CloseElement();
 					}
 					if ( persist.OpenElement( "Line"))
@@ -159,16 +159,16 @@ namespace ChartFX.WinForms
 				this.attributes.stacked = (Stacked)persist.Serialize( "Stacked", this.attributes.stacked, Stacked.No);
 				persist.Serialize( "MarkerStep", ref this.attributes.markerStep, (short)1);
 				Gallery gallery = (Gallery)persist.Serialize( "Gallery", this.attributes.gallery, Gallery.Lines);
-				this.pointLabelOrganizer = (PointLabelOrganizer)persist.Serialize("PointLabelOrganizer", this.pointLabelOrganizer, "PointLabelOrganizer", (ObjFlags)0);
+				this.pointLabelOrganizer = (PointLabelOrganizer)persist.Serialize("PointLabelOrganizer", this.pointLabelOrganizer, "PointLabelOrganizer", ObjFlags.None);
 				IGalleryType galleryType3 = null;
 				// Galleries numbered above 20 carry their own index and attribute object, which
 				// are only stored in the compact format.
 				if ( (int)gallery > 20)
 				{
-					if ( ( (int)persist.Flags & 2) == 0)
+					if ( ( persist.Flags & PersFlags.Flags) == 0)
 					{
 						persist.Serialize( "GalleryIndex", ref this.attributes.galleryIndex, 0);
-						this.attributes.galleryType = (IGalleryType)persist.Serialize( "GalleryAttributes", this.attributes.galleryType, null, (ObjFlags)64);
+						this.attributes.galleryType = (IGalleryType)persist.Serialize( "GalleryAttributes", this.attributes.galleryType, null, ObjFlags.Polymorphic);
 					}
 					galleryType3 = this.attributes.galleryType;
 				}

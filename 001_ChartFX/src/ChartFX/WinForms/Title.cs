@@ -92,11 +92,11 @@ namespace ChartFX.WinForms
 				m_saLineAlignment = (StringAlignment) persist.Serialize("LineAlignment", (System.Enum) m_saLineAlignment, (System.Enum) m_saLineAlignmentDefault);
 				// Link.a returns the link to keep, so m_Link may be replaced during loading.
 				m_Link = Link.a(persist, m_Link);
-				// With bit 2 of the persist flags the flags are read as two separate named values.
+				// With the Flags persist flag the flags are read as two separate named values.
 				// Otherwise the whole enum is read as one value whose default is PlotAreaOnly.
-				if (((int) persist.Flags & 2) != 0)
+				if ((persist.Flags & PersFlags.Flags) != 0)
 				{
-					m_eFlags = (TitleFlags)(int) ChartUtilities.SerializeFlag(persist, "PlotAreaOnly", (uint) m_eFlags, 1u, true, true);
+					m_eFlags = (TitleFlags)(int) ChartUtilities.SerializeFlag(persist, "PlotAreaOnly", (uint) m_eFlags, (uint) TitleFlags.PlotAreaOnly, true, true);
 					m_eFlags = (TitleFlags)(int) ChartUtilities.SerializeFlag(persist, "RichText", (uint) m_eFlags, (uint) TitleFlags.RichText, false, true);
 				}
 				else

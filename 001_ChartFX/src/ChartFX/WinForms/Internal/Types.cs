@@ -280,8 +280,7 @@ namespace ChartFX.WinForms.Internal
     public enum AttributesFlags
     {
         None = 0,
-        // The values the painter clears by number (MarkPainter: Show3D, Horizontal, Cluster) and the
-        // global attributes write by number (GlobalAttributes.Serialize: the others but HideSeries).
+        // The values the painter clears by number (MarkPainter: Show3D, Horizontal, Cluster).
         Cluster = 0x20000,
         EachBar = 0x10000,
         HideSeries = 0x4,
@@ -682,7 +681,7 @@ namespace ChartFX.WinForms.Internal
     [System.Flags]
     public enum PersFlags
     {
-        // Merge (keep what a load leaves unset) and Flags (one named entry per flag) are read by number as 1 and 2.
+        // Merge keeps what a load leaves unset; Flags writes one named entry per flag.
         None = 0,
         Copy = 0x1000,
         DoubleQuoteCfxAssemblyNames = 0x80000,
