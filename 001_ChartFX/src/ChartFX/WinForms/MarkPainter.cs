@@ -7,24 +7,24 @@ namespace ChartFX.WinForms
 {
 	internal sealed partial class MarkPainter : PaintMarkBase
 	{
-		private const PaintBar DefaultPaintBar = (PaintBar)0x1;
-		private const PaintBar PaintBarBackground = (PaintBar)0x80;
+		private const PaintBar DefaultPaintBar = PaintBar.Default;
+		private const PaintBar PaintBarBackground = PaintBar.Background;
 		private const PaintBar PaintBarSmooth = (PaintBar)0x800;
-		private const PaintBar PaintBarContent = (PaintBar)0x10000;
-		private const PaintBar PaintBarFrame = (PaintBar)0x20000;
-		private const PaintBar PaintBarAllParts = (PaintBar)0x30000;
-		private const SmoothFlags SmoothAll = (SmoothFlags)7;
-		private const ElementColor PointLabelTextColor = (ElementColor)9;
+		private const PaintBar PaintBarContent = PaintBar.Contents;
+		private const PaintBar PaintBarFrame = PaintBar.Frame;
+		private const PaintBar PaintBarAllParts = PaintBar.Contents | PaintBar.Frame;
+		private const SmoothFlags SmoothAll = SmoothFlags.All;
+		private const ElementColor PointLabelTextColor = ElementColor.PointLabelText;
 		private const ElementColor NoticeTextColor = (ElementColor)11;
-		private const AttributesFlags DepthFlag = (AttributesFlags)0x100;
-		private const AttributesFlags HorizontalFlag = (AttributesFlags)0x200;
-		private const AttributesFlags ClusterFlag = (AttributesFlags)0x20000;
-		private const MultiFlag MonochromeMultiFlag = (MultiFlag)0x10;
-		private const AxisPaint AxisPaintPlain = (AxisPaint)32768;
-		private const AxisPaint AxisPaintDefault = (AxisPaint)32799;
-		private const AxisPaint AxisPaintMaskA = (AxisPaint)0x3;
-		private const AxisPaint AxisPaintMaskB = (AxisPaint)0x4;
-		private const ExtensionKind PaintExtension = (ExtensionKind)1;
+		private const AttributesFlags DepthFlag = AttributesFlags.Show3D;
+		private const AttributesFlags HorizontalFlag = AttributesFlags.Horizontal;
+		private const AttributesFlags ClusterFlag = AttributesFlags.Cluster;
+		private const MultiFlag MonochromeMultiFlag = MultiFlag.Color;
+		private const AxisPaint AxisPaintPlain = AxisPaint.Before;
+		private const AxisPaint AxisPaintDefault = AxisPaint.Before | AxisPaint.Grid | AxisPaint.CustomGrid | AxisPaint.Labels | AxisPaint.Axis | AxisPaint.Title;
+		private const AxisPaint AxisPaintMaskA = AxisPaint.Grid | AxisPaint.CustomGrid;
+		private const AxisPaint AxisPaintMaskB = AxisPaint.Labels;
+		private const ExtensionKind PaintExtension = ExtensionKind.PaintX;
 
 		public MarkPainter(IGraphicsEx graph)
 		{

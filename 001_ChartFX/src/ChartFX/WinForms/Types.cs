@@ -52,8 +52,8 @@ namespace ChartFX.WinForms
     [System.Flags]
     public enum AxisPaint
     {
-        // The painter asks panes and X axes for Before plus the five parts (0x801F) and masks by number the grid lines
-        // (0x3) and labels (0x4), which scroll with the content.
+        // The painter asks panes and X axes for Before plus the five parts and masks out the grid lines (Grid and
+        // CustomGrid) and the labels, which scroll with the content.
         None = 0,
         After = 0x20,
         Axis = 0x8,

@@ -176,8 +176,6 @@ namespace ChartFX.WinForms.Internal
     [System.Flags]
     public enum PaintBar : long
     {
-        // By number: the painter's Default 0x1, Background 0x80, Contents 0x10000, Frame 0x20000 (MarkPainter), and the
-        // Complete 0x2 and Client 0x8 every chart paint adds, which Chart.BeginPaintBar tests.
         Background = 0x80,
         BackgroundFilled = 0x200,
         Backscreen = 0x4,
@@ -280,7 +278,6 @@ namespace ChartFX.WinForms.Internal
     public enum AttributesFlags
     {
         None = 0,
-        // The values the painter clears by number (MarkPainter: Show3D, Horizontal, Cluster).
         Cluster = 0x20000,
         EachBar = 0x10000,
         HideSeries = 0x4,
@@ -858,7 +855,6 @@ namespace ChartFX.WinForms.Internal
         AntiAlias = 0x1,
         HighQuality = 0x2,
         Text = 0x4,
-        // The painter smooths everything with (SmoothFlags)7.
         All = AntiAlias | HighQuality | Text,
         Fast = 0x8,
         Antialiasing = AntiAlias,
