@@ -637,7 +637,7 @@ namespace ChartFX.WinForms
 			{
 				source = globalAttributes.GetSeriesAttributes (series);
 			}
-			count = source.k ();
+			count = source.RequiredSeries;
 			if (count == 1)
 			{
 				first = series;

@@ -447,7 +447,7 @@ namespace ChartFX.WinForms
 			{
 				Pane pane = null;
 				ScaleInfoBase si = m_ambient.ScaleInfo;
-				if (((si.m_dwTypeProp & GalleryProp.OneSeries) != 0) || (si.m_seriesCount <= m_chart.AllSeries.k())
+				if (((si.m_dwTypeProp & GalleryProp.OneSeries) != 0) || (si.m_seriesCount <= m_chart.AllSeries.RequiredSeries)
 					|| (s < 0))
 				{
 					e.Mode = HighlightModes.Immediate;

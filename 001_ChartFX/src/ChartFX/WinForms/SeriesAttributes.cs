@@ -142,11 +142,6 @@ namespace ChartFX.WinForms
 			get { return GalleryHolder.GetReqSeries(); }
 		}
 
-		internal int k()
-		{
-			return RequiredSeries;
-		}
-
 		/// <summary>Gives the series its own gallery, with the type object that draws it.</summary>
 		internal void a(Gallery gallery, int galleryIndex, IGalleryType galleryType, IGalleryTypeEx galleryTypeEx)
 		{
