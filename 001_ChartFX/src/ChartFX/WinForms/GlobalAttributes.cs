@@ -919,7 +919,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>True when the active gallery colours each point, not each series.</summary>
-		internal bool r()
+		internal bool ColorsEachPoint()
 		{
 			return ( this.TypeProp & GalleryProp.OneSeries) != 0 || this.attributes.IsFlag( AttributesFlags.EachBar);
 		}

@@ -387,7 +387,7 @@ namespace ChartFX.WinForms
 			}
 			if ( code == AttributeCode.Color )
 			{
-				if ( !m_chart.AllSeries.r() )
+				if ( !m_chart.AllSeries.ColorsEachPoint() )
 				{
 					m_chart.Series[m_s].Color = (Color)value;
 					return;
