@@ -85,15 +85,15 @@ namespace ChartFX.WinForms {
             // same shared sequence; the colour cycles through 16 default series colours.
             nameIndex = (nameIndex + 1) % names.Length;
             colorIndex = (colorIndex + 1) % 16;
-            this.bounds = new Rectangle(0, 0, 100, 100);
+            this.bounds = new Rectangle(0, 0, BubbleWidth, BubbleHeight);
             // Right-moving bubbles start one bubble width off the left edge; left-moving ones
             // start at the right edge.
-            this.position = ((this.direction > 0) ? -100 : 0);
-            this.bounds.X = ((this.direction > 0) ? -100 : this.control.Width);
+            this.position = ((this.direction > 0) ? -BubbleWidth : 0);
+            this.bounds.X = ((this.direction > 0) ? -BubbleWidth : this.control.Width);
             // Falling paths are moved further down and rising ones shifted up by half the bubble
             // height, to keep more of the path inside the chart.
             if (this.slope < 0) {
-                this.offsetY += ((this.control.Height - 100) / 2);
+                this.offsetY += ((this.control.Height - BubbleHeight) / 2);
             } else {
                 this.offsetY -= 50;
             }
@@ -123,8 +123,8 @@ namespace ChartFX.WinForms {
             // The bubble travels along a line: Y = position * slope + offsetY, with slope in (-1,
             // 1]; for example position 50, slope 0.5 and offsetY 30 give Y = 55.
             this.bounds.Y = (int) ((this.position * this.slope) + this.offsetY);
-            this.position += 2;
-            this.distance += 2;
+            this.position += Step;
+            this.distance += Step;
             // Once a follower exists, only the last banner in the chain triggers Refresh, so the
             // control is repainted once per tick rather than once per bubble.
             if (this.next == null) {
