@@ -172,7 +172,7 @@ namespace ChartFX.WinForms.Adornments {
 				// from baseSource, and only when they differ.
 				AdornmentPainter.ReadFlags(source, "border.txt", out subFolder);
 				if (!string.IsNullOrEmpty(subFolder)) {
-					source = PaintHelper.a(source, subFolder);
+					source = PaintHelper.SubFolder(source, subFolder);
 				}
 				frameLoader = new global::AdornmentLayout(source, null, baseSource, path, null, null);
 				// The new loader is stored so later instances of this type share it.
@@ -480,9 +480,9 @@ namespace ChartFX.WinForms.Adornments {
 
 		/// <summary>Used internally.</summary>
 		void IAdornment.GetInternalOffset(IAdornment adorn, DockArea dock, out int dimStart, out int dimDim) {
-			// For the docks selected by PaintHelper.a, the offset uses the image's vertical span.
+			// For the docks selected by PaintHelper.IsVerticalDock, the offset uses the image's vertical span.
 			// For the other docks it uses the horizontal span.
-			if (PaintHelper.a(dock)) {
+			if (PaintHelper.IsVerticalDock(dock)) {
 				dimStart = loader.ImageRect.Top;
 				dimDim = loader.ImageRect.Height;
 				return;
@@ -622,14 +622,14 @@ namespace ChartFX.WinForms.Adornments {
 				// a not fully opaque color lets the info's own background show under the paint
 				// info's background, and a fully transparent color paints only that lower layer.
 				if (adornmentInfo.adornmentBack == paintInfo.adornmentBack) {
-					PaintHelper.a(ref paintInfo, ref rcBack, paintInfo.adornmentBack, adornmentInfo.clrBack);
+					PaintHelper.PaintBack(ref paintInfo, ref rcBack, paintInfo.adornmentBack, adornmentInfo.clrBack);
 				}
 				else {
 					if (adornmentInfo.clrBack.A != 255) {
-						PaintHelper.a(ref paintInfo, ref rcBack, adornmentInfo.adornmentBack, adornmentInfo.clrBack);
+						PaintHelper.PaintBack(ref paintInfo, ref rcBack, adornmentInfo.adornmentBack, adornmentInfo.clrBack);
 					}
 					if (adornmentInfo.clrBack.A != 0) {
-						PaintHelper.a(ref paintInfo, ref rcBack, paintInfo.adornmentBack, adornmentInfo.clrBack);
+						PaintHelper.PaintBack(ref paintInfo, ref rcBack, paintInfo.adornmentBack, adornmentInfo.clrBack);
 					}
 				}
 			}
@@ -664,7 +664,7 @@ namespace ChartFX.WinForms.Adornments {
 		private void PaintBar(ref PaintInfo paintInfo, ref Rectangle rectContent, DockArea area, ref AdornmentInfo adornmentInfo) {
 			int dim, pos, reduceDim;
 			Rectangle rcFrame;
-			bool isVertical = PaintHelper.a(area);
+			bool isVertical = PaintHelper.IsVerticalDock(area);
 
 			// With an external mask, the bar takes a BorderWidth- or Spacing-sized strip filled
 			// with the external color. The whole background is then repainted in the remaining
@@ -694,7 +694,7 @@ namespace ChartFX.WinForms.Adornments {
 					}
 					rcFrame = new Rectangle(rectContent.X, pos, rectContent.Width, dim);
 				}
-				PaintHelper.a(ref paintInfo, ref rcFrame, null, adornmentInfo.clrExternal);
+				PaintHelper.PaintBack(ref paintInfo, ref rcFrame, null, adornmentInfo.clrExternal);
 				PaintBackground(ref adornmentInfo, ref paintInfo, ref rectContent, false);
 				return;
 			}
@@ -744,7 +744,7 @@ namespace ChartFX.WinForms.Adornments {
 				adornmentInfo.rBack.Height -= reduceDim;
 			}
 			if (!adornmentInfo.bNoBack) {
-				PaintHelper.a(ref paintInfo, ref rcBack, paintInfo.adornmentBack, adornmentInfo.clrBack);
+				PaintHelper.PaintBack(ref paintInfo, ref rcBack, paintInfo.adornmentBack, adornmentInfo.clrBack);
 			}
 
 			rcFrame = rectContent;
@@ -873,7 +873,7 @@ namespace ChartFX.WinForms.Adornments {
 			if (fMaskExternal) {
 				frm.a(ref rect, true, loader);
 			}
-			if (PaintHelper.a(area)) {
+			if (PaintHelper.IsVerticalDock(area)) {
 				// These reductions must match the ones PaintBar applies, or the layout and the
 				// painting disagree.
 				reduceDim = fMaskExternal ? loader.BorderWidth : loader.ImageRect.Width;

@@ -28,13 +28,8 @@ namespace ChartFX.WinForms.Adornments
 			back.Draw(AdornmentItem.Background, paintInfo.gx, ref rect, ref info, ref paintInfo);
 		}
 
-		internal static void a(ref PaintInfo paintInfo, ref Rectangle rect, IAdornment back, Color color)
-		{
-			PaintBack(ref paintInfo, ref rect, back, color);
-		}
-
 		/// <summary>The entries of a skin's source under a folder.</summary>
-		internal static IDataReader a(IDataReader source, string folder)
+		internal static IDataReader SubFolder(IDataReader source, string folder)
 		{
 			return new ResourceLocator(folder, source);
 		}

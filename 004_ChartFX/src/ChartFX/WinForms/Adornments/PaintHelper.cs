@@ -16,10 +16,5 @@ namespace ChartFX.WinForms.Adornments
 		{
 			return dock == DockArea.Top || dock == DockArea.Bottom;
 		}
-
-		internal static bool a(DockArea dock)
-		{
-			return IsVerticalDock(dock);
-		}
 	}
 }
