@@ -15,10 +15,10 @@ internal sealed class AdornmentLayout : AdornmentPainter, IBorderPainter
 	internal ImageLocator PrimaryLocator;
 	internal ImageLocator SecondaryLocator;
 	// The color to colorize the skin with; empty takes the skin's own.
-	internal Color c;
+	internal Color SkinColor;
 	// An adornment painted in place of the inner frame.
-	internal IAdornment d;
-	internal IFrameAmbient e;
+	internal IAdornment Inner;
+	internal IFrameAmbient Ambient;
 
 	private readonly AdornmentPainter painter;
 	private readonly bool ownsImages;
@@ -54,7 +54,7 @@ internal sealed class AdornmentLayout : AdornmentPainter, IBorderPainter
 		foreach (KeyValuePair<BorderRegion, Rectangle> piece in outerPieces)
 			SecondaryLocator.Add(piece.Key, maskExt, piece.Value);
 		pieces = null;
-		d = inner;
+		Inner = inner;
 		ownsImages = true;
 	}
 
@@ -64,7 +64,7 @@ internal sealed class AdornmentLayout : AdornmentPainter, IBorderPainter
 	{
 		PrimaryLocator = skin.PrimaryLocator;
 		SecondaryLocator = skin.SecondaryLocator;
-		d = skin.d;
+		Inner = skin.Inner;
 		painter = new CornerImagePainter(this);
 	}
 
@@ -105,18 +105,18 @@ internal sealed class AdornmentLayout : AdornmentPainter, IBorderPainter
 	}
 
 	/// <summary>The color to colorize with.</summary>
-	internal Color a()
+	internal Color GetSkinColor()
 	{
-		return c;
+		return SkinColor;
 	}
 
-	internal void b(Color color)
+	internal void SetSkinColor(Color color)
 	{
-		c = color;
+		SkinColor = color;
 	}
 
 	/// <summary>Releases the layout.</summary>
-	internal void b()
+	internal void Release()
 	{
 		if (painter != null)
 			painter.Dispose();
@@ -126,38 +126,38 @@ internal sealed class AdornmentLayout : AdornmentPainter, IBorderPainter
 	/// Gets ready to paint: the mask layer takes the border's color, else the skin's own color, else
 	/// the ambient's color for the skin's element, else the external color.
 	/// </summary>
-	internal void a(AdornmentPainter loader, Color colorExternal)
+	internal void PrepareColor(AdornmentPainter loader, Color colorExternal)
 	{
-		Color color = c;
+		Color color = SkinColor;
 		if (color.IsEmpty)
 			color = loader.BorderColor;
 		if (color.IsEmpty || color == Color.Transparent)
-			color = e != null ? ((IAmbientDisplay)e).GetElementColor(loader.FillColorKind) : colorExternal;
+			color = Ambient != null ? ((IAmbientDisplay)Ambient).GetElementColor(loader.FillColorKind) : colorExternal;
 		painter.SetRecolor(color);
 	}
 
 	/// <summary>The size of a piece.</summary>
-	internal Size a(BorderRegion pos)
+	internal Size MeasurePiece(BorderRegion pos)
 	{
 		return painter.MeasureImage(pos);
 	}
 
 	/// <summary>Draws a piece over the rectangle; a piece the skin lacks is not drawn.</summary>
-	internal void a(IGraphicsEx gx, BorderRegion pos, ref Rectangle rc)
+	internal void DrawPiece(IGraphicsEx gx, BorderRegion pos, ref Rectangle rc)
 	{
 		if (SecondaryLocator.Contains(pos))
 			painter.DrawImageLayers(gx, pos, ref rc);
 	}
 
 	/// <summary>Lays a side's piece along the rectangle, dim thick; bulk for a side that runs horizontally.</summary>
-	internal void a(IGraphicsEx gx, BorderRegion pos, ref Rectangle rc, int dim, bool bulk)
+	internal void TilePiece(IGraphicsEx gx, BorderRegion pos, ref Rectangle rc, int dim, bool bulk)
 	{
 		if (SecondaryLocator.Contains(pos))
 			painter.DrawTiledEdges(gx, pos, ref rc, dim, bulk);
 	}
 
 	/// <summary>Draws the external corners when the skin has them.</summary>
-	internal void a(ref PaintInfo pi, ref Rectangle rc)
+	internal void PaintOuterCorners(ref PaintInfo pi, ref Rectangle rc)
 	{
 		if (SecondaryLocator.Contains(BorderRegion.OuterTopLeft) && SecondaryLocator.Contains(BorderRegion.OuterTopRight) &&
 			SecondaryLocator.Contains(BorderRegion.OuterBottomLeft) && SecondaryLocator.Contains(BorderRegion.OuterBottomRight))
@@ -165,13 +165,13 @@ internal sealed class AdornmentLayout : AdornmentPainter, IBorderPainter
 	}
 
 	/// <summary>Insets the rectangle by the skin's pieces.</summary>
-	internal bool a(ref Rectangle rc, bool bulk, AdornmentPainter loader)
+	internal bool InsetByPieces(ref Rectangle rc, bool bulk, AdornmentPainter loader)
 	{
 		return painter.InsetClientRect(ref rc, bulk, loader);
 	}
 
 	/// <summary>A rectangle of negative size is made empty, so the pieces are laid from its corner.</summary>
-	internal void a(ref Rectangle rc, AdornmentPainter loader)
+	internal void ClampToEmpty(ref Rectangle rc, AdornmentPainter loader)
 	{
 		if (rc.Width < 0)
 			rc.Width = 0;
@@ -180,7 +180,7 @@ internal sealed class AdornmentLayout : AdornmentPainter, IBorderPainter
 	}
 
 	/// <summary>The rectangle less the margins (left, top, right, bottom in X, Y, Width, Height).</summary>
-	internal Rectangle a(ref Rectangle rc, ref Rectangle margins)
+	internal Rectangle InsetByMargins(ref Rectangle rc, ref Rectangle margins)
 	{
 		return new Rectangle(rc.X + margins.X, rc.Y + margins.Y, rc.Width - margins.X - margins.Width, rc.Height - margins.Y - margins.Height);
 	}
@@ -189,7 +189,7 @@ internal sealed class AdornmentLayout : AdornmentPainter, IBorderPainter
 	/// The segments placed in the rectangle: a negative X or Y counts from its right or bottom, and a
 	/// width or height of zero or less reaches that far short of its far edge. Null without segments.
 	/// </summary>
-	internal Rectangle[] a(BorderSegment[] segments, Rectangle rc)
+	internal Rectangle[] PlaceSegments(BorderSegment[] segments, Rectangle rc)
 	{
 		if (segments == null)
 			return null;
