@@ -39,23 +39,23 @@ namespace ChartFX.WinForms.Adornments {
 			for (int n = 0; n < count; n++) {
 				// The cast assumes the enum values run contiguously from 0 to count-1, so index n
 				// stands for value n.
-				ImageBorder.TypeInfos[n].c = (ImageBorderType)n;
+				ImageBorder.TypeInfos[n].ResourceType = (ImageBorderType)n;
 			}
-			// These entries load their resources under the shared type's name (ti.c in SetType).
+			// These entries load their resources under the shared type's name (ti.ResourceType in SetType).
 			// The layout path passed to the loader stays the requested type's own name.
-			ImageBorder.TypeInfos[3].c = ImageBorderType.Arch;
-			ImageBorder.TypeInfos[4].c = ImageBorderType.Arch;
-			ImageBorder.TypeInfos[5].c = ImageBorderType.Arch;
-			ImageBorder.TypeInfos[7].c = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[8].c = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[9].c = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[10].c = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[11].c = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[12].c = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[13].c = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[17].c = ImageBorderType.Rounded;
-			ImageBorder.TypeInfos[18].c = ImageBorderType.Rounded;
-			ImageBorder.TypeInfos[19].c = ImageBorderType.Rounded;
+			ImageBorder.TypeInfos[3].ResourceType = ImageBorderType.Arch;
+			ImageBorder.TypeInfos[4].ResourceType = ImageBorderType.Arch;
+			ImageBorder.TypeInfos[5].ResourceType = ImageBorderType.Arch;
+			ImageBorder.TypeInfos[7].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[8].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[9].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[10].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[11].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[12].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[13].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[17].ResourceType = ImageBorderType.Rounded;
+			ImageBorder.TypeInfos[18].ResourceType = ImageBorderType.Rounded;
+			ImageBorder.TypeInfos[19].ResourceType = ImageBorderType.Rounded;
 		}
 
 		/// <summary>Initializes a new instance of the ImageBorder class.</summary>
@@ -159,12 +159,12 @@ namespace ChartFX.WinForms.Adornments {
 
 			BorderStyle ti = ImageBorder.TypeInfos[hc];
 			// A loader cached by an earlier instance of the same type is reused as is.
-			if (ti.cf != null) {
-				frameLoader = ti.cf;
+			if (ti.Loader != null) {
+				frameLoader = ti.Loader;
 			}
 			else {
 				string path = t.ToString();
-				IDataReader source = new ResourceLocator("Res.", ti.c.ToString());
+				IDataReader source = new ResourceLocator("Res.", ti.ResourceType.ToString());
 				IDataReader baseSource = source;
 				string subFolder;
 
@@ -177,7 +177,7 @@ namespace ChartFX.WinForms.Adornments {
 				frameLoader = new global::AdornmentLayout(source, null, baseSource, path, null, null);
 				// The new loader is stored so later instances of this type share it.
 				if (ImageBorder.CompletedLoading) {
-					ImageBorder.TypeInfos[hc].a(frameLoader);
+					ImageBorder.TypeInfos[hc].KeepLoader(frameLoader);
 				}
 				baseSource.Dispose();
 				if (source != baseSource) {
@@ -412,7 +412,7 @@ namespace ChartFX.WinForms.Adornments {
 			// For built-in types the per-type mutex serializes drawing, because every instance of
 			// that type shares the cached loader.
 			if (CompletedLoading && hardCodedItem != -1) {
-				lum = TypeInfos[hardCodedItem].b;
+				lum = TypeInfos[hardCodedItem].Lock;
 
 				if (lum != null) {
 					lum.WaitOne();
