@@ -43,19 +43,19 @@ namespace ChartFX.WinForms.Adornments {
 			}
 			// These entries load their resources under the shared type's name (ti.ResourceType in SetType).
 			// The layout path passed to the loader stays the requested type's own name.
-			ImageBorder.TypeInfos[3].ResourceType = ImageBorderType.Arch;
-			ImageBorder.TypeInfos[4].ResourceType = ImageBorderType.Arch;
-			ImageBorder.TypeInfos[5].ResourceType = ImageBorderType.Arch;
-			ImageBorder.TypeInfos[7].ResourceType = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[8].ResourceType = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[9].ResourceType = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[10].ResourceType = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[11].ResourceType = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[12].ResourceType = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[13].ResourceType = ImageBorderType.Solid;
-			ImageBorder.TypeInfos[17].ResourceType = ImageBorderType.Rounded;
-			ImageBorder.TypeInfos[18].ResourceType = ImageBorderType.Rounded;
-			ImageBorder.TypeInfos[19].ResourceType = ImageBorderType.Rounded;
+			ImageBorder.TypeInfos[(int)ImageBorderType.Arch2].ResourceType = ImageBorderType.Arch;
+			ImageBorder.TypeInfos[(int)ImageBorderType.Arch3].ResourceType = ImageBorderType.Arch;
+			ImageBorder.TypeInfos[(int)ImageBorderType.Arch4].ResourceType = ImageBorderType.Arch;
+			ImageBorder.TypeInfos[(int)ImageBorderType.Solid2].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[(int)ImageBorderType.Solid3].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[(int)ImageBorderType.Solid4].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[(int)ImageBorderType.Solid5].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[(int)ImageBorderType.Solid6].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[(int)ImageBorderType.Solid7].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[(int)ImageBorderType.Solid8].ResourceType = ImageBorderType.Solid;
+			ImageBorder.TypeInfos[(int)ImageBorderType.RoundedShadow].ResourceType = ImageBorderType.Rounded;
+			ImageBorder.TypeInfos[(int)ImageBorderType.Rounded2].ResourceType = ImageBorderType.Rounded;
+			ImageBorder.TypeInfos[(int)ImageBorderType.Rounded3].ResourceType = ImageBorderType.Rounded;
 		}
 
 		/// <summary>Initializes a new instance of the ImageBorder class.</summary>
