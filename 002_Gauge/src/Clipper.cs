@@ -17,13 +17,13 @@ internal sealed class Clipper : IDisposable
 	}
 
 	/// <summary>The path shadows are limited to.</summary>
-	public GraphicsPath a()
+	public GraphicsPath Path()
 	{
 		return this.path;
 	}
 
 	/// <summary>How the path limits them.</summary>
-	public ClipMode b()
+	public ClipMode Mode()
 	{
 		return this.mode;
 	}

@@ -63,7 +63,7 @@ internal sealed class ElementModel
 	{
 		foreach (Shape shape in this.composite.Shapes)
 		{
-			this.FillShape(graphics, state.a(shape));
+			this.FillShape(graphics, state.MaskOf(shape));
 		}
 	}
 
@@ -75,8 +75,8 @@ internal sealed class ElementModel
 	{
 		foreach (Shape shape in this.composite.Shapes)
 		{
-			Mask mask = state.a(shape);
-			if ((shape.f() & MaskTypes.Shadow) == 0)
+			Mask mask = state.MaskOf(shape);
+			if ((shape.MaskType() & MaskTypes.Shadow) == 0)
 			{
 				this.FillShape(graphics, mask);
 				continue;
@@ -84,8 +84,8 @@ internal sealed class ElementModel
 			Region clip = graphics.Clip;
 			Matrix transform = graphics.Transform;
 			graphics.Transform = new Matrix();
-			CombineMode mode = clipper.b() == ClipMode.Union ? CombineMode.Union : clipper.b() == ClipMode.Exclude ? CombineMode.Exclude : CombineMode.Intersect;
-			graphics.Graphics.SetClip(clipper.a(), mode);
+			CombineMode mode = clipper.Mode() == ClipMode.Union ? CombineMode.Union : clipper.Mode() == ClipMode.Exclude ? CombineMode.Exclude : CombineMode.Intersect;
+			graphics.Graphics.SetClip(clipper.Path(), mode);
 			graphics.Transform = transform;
 			this.FillShape(graphics, mask);
 			graphics.Clip = clip;
@@ -94,13 +94,13 @@ internal sealed class ElementModel
 
 	private void FillShape(ChartFX.WinForms.Internal.IGraphicsEx graphics, Mask mask)
 	{
-		if (mask == null || !mask.i() || mask.Color.A == 0)
+		if (mask == null || !mask.IsVisible() || mask.Color.A == 0)
 		{
 			return;
 		}
 		using (Brush brush = new SolidBrush(mask.Color))
 		{
-			graphics.FillPath(brush, mask.Shape.h());
+			graphics.FillPath(brush, mask.Shape.Path());
 		}
 	}
 }

@@ -30,13 +30,13 @@ internal sealed class Mask
 	}
 
 	/// <summary>What the shape stands for.</summary>
-	public MaskTypes g()
+	public MaskTypes MaskType()
 	{
-		return this.shape.f();
+		return this.shape.MaskType();
 	}
 
 	/// <summary>Whether the shape is shown.</summary>
-	public bool i()
+	public bool IsVisible()
 	{
 		return this.visible;
 	}
@@ -47,19 +47,19 @@ internal sealed class Mask
 	}
 
 	/// <summary>Whether the shape keeps its own transparency.</summary>
-	public bool b()
+	public bool KeepsOwnAlpha()
 	{
-		return (this.shape.f() & MaskTypes.SpecialEffects) != 0;
+		return (this.shape.MaskType() & MaskTypes.SpecialEffects) != 0;
 	}
 
 	/// <summary>Colours the shape, keeping its current transparency.</summary>
-	public void a(Color value)
+	public void SetColor(Color value)
 	{
 		this.color = Color.FromArgb(this.color.A, value);
 	}
 
 	/// <summary>Sets the shape's transparency (0 clear, 255 opaque).</summary>
-	public void a(int alpha)
+	public void SetAlpha(int alpha)
 	{
 		this.color = Color.FromArgb(alpha, this.color);
 	}

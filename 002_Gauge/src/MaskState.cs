@@ -21,19 +21,19 @@ internal sealed class MaskState
 	}
 
 	/// <summary>The number of masks.</summary>
-	public int a()
+	public int Count()
 	{
 		return this.ordered.Count;
 	}
 
 	/// <summary>The number of masks standing for any of the types.</summary>
-	public int a(MaskTypes type)
+	public int CountOf(MaskTypes type)
 	{
 		return this.GetMaskData(type).Length;
 	}
 
 	/// <summary>The shape's mask, or null for a shape of another image.</summary>
-	public Mask a(Shape shape)
+	public Mask MaskOf(Shape shape)
 	{
 		return (Mask)this.masks[shape];
 	}
@@ -43,7 +43,7 @@ internal sealed class MaskState
 		ArrayList found = new ArrayList();
 		foreach (Mask mask in this.ordered)
 		{
-			if ((mask.g() & type) != 0)
+			if ((mask.MaskType() & type) != 0)
 			{
 				found.Add(mask);
 			}

@@ -47,15 +47,15 @@ internal class MaskedElement : ElementBase, IMaskable
 		bool flag = this.model.d();
 		for (int i = 0; i < this.model.k().Count; i++)
 		{
-			Shape item = this.model.k().a(i);
+			Shape item = this.model.k().GetShape(i);
 			// When the model flag is set, special-effect shapes and shapes with no mask type are
 			// left out of the cached paths.
-			if (flag && ((item.f() & MaskTypes.SpecialEffects) != 0 || item.f() == 0))
+			if (flag && ((item.MaskType() & MaskTypes.SpecialEffects) != 0 || item.MaskType() == 0))
 			{
 				continue;
 			}
 			// Cloned before transforming so the model's own shape path stays in model coordinates.
-			GraphicsPath graphicsPath = (GraphicsPath)item.h().Clone();
+			GraphicsPath graphicsPath = (GraphicsPath)item.Path().Clone();
 			graphicsPath.Transform(this.ViewTransform().Transform());
 			arrayLists.Add(new MaskedPath(graphicsPath, item));
 		}
@@ -130,21 +130,21 @@ internal class MaskedElement : ElementBase, IMaskable
 	{
 		MaskTypes maskType = MaskTypes.Shadow;
 		// The outline follows shadow shapes when any exist, otherwise the colour shapes.
-		if (this.GetMaskState().a(MaskTypes.Shadow) == 0)
+		if (this.GetMaskState().CountOf(MaskTypes.Shadow) == 0)
 		{
 			maskType = MaskTypes.Color;
 		}
 		System.Drawing.Drawing2D.GraphicsPath graphicsPath = new System.Drawing.Drawing2D.GraphicsPath();
 		foreach (Shape shape in this.model.k())
 		{
-			Mask item = this.GetMaskState().a(shape);
+			Mask item = this.GetMaskState().MaskOf(shape);
 			if (item == null)
 			{
 				continue;
 			}
-			if ((item.g() & maskType) != 0 && item.i())
+			if ((item.MaskType() & maskType) != 0 && item.IsVisible())
 			{
-				graphicsPath.AddPath(shape.h(), false);
+				graphicsPath.AddPath(shape.Path(), false);
 			}
 		}
 		graphicsPath.Transform(this.ViewTransform().Transform());
@@ -187,7 +187,7 @@ internal class MaskedElement : ElementBase, IMaskable
 	{
 		// With an empty mask state every cached path is returned, whatever type or visibility was
 		// asked for.
-		if (this.GetMaskState().a() == 0)
+		if (this.GetMaskState().Count() == 0)
 		{
 			bSkipTypeCheck = true;
 			bSkipVisibleCheck = true;
@@ -197,12 +197,12 @@ internal class MaskedElement : ElementBase, IMaskable
 		for (int i = 0; i < maskedPaths.Length; i++)
 		{
 			MaskedPath entry = maskedPaths[i];
-			Mask item = this.GetMaskState().a(entry.Element());
-			if (!bSkipVisibleCheck && !item.i())
+			Mask item = this.GetMaskState().MaskOf(entry.Element());
+			if (!bSkipVisibleCheck && !item.IsVisible())
 			{
 				continue;
 			}
-			if (!bSkipTypeCheck && (entry.Element().f() & mType) == 0)
+			if (!bSkipTypeCheck && (entry.Element().MaskType() & mType) == 0)
 			{
 				continue;
 			}
@@ -223,11 +223,11 @@ internal class MaskedElement : ElementBase, IMaskable
 		for (int i = 0; i < masks.Length; i++)
 		{
 			Mask vectorialLayerMask = masks[i];
-			vectorialLayerMask.a(appliedColor);
+			vectorialLayerMask.SetColor(appliedColor);
 			// The element's transparency is applied only to masks for which this returns false.
-			if (!vectorialLayerMask.b())
+			if (!vectorialLayerMask.KeepsOwnAlpha())
 			{
-				vectorialLayerMask.a(this.color.AlphaTransparency);
+				vectorialLayerMask.SetAlpha(this.color.AlphaTransparency);
 			}
 		}
 	}

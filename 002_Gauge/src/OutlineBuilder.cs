@@ -44,9 +44,9 @@ internal class OutlineBuilder
 			GraphicsPath graphicsPath1 = null;
 			// In this clip mode the outline becomes a plain rectangle: the clip bounds intersected
 			// with the mask bounds. If they do not overlap the rectangle is empty.
-			if (vectorialLayer.GetClipper() != null && vectorialLayer.GetClipper().b() == ClipMode.Intersect)
+			if (vectorialLayer.GetClipper() != null && vectorialLayer.GetClipper().Mode() == ClipMode.Intersect)
 			{
-				RectangleF bounds = vectorialLayer.GetClipper().a().GetBounds();
+				RectangleF bounds = vectorialLayer.GetClipper().Path().GetBounds();
 				RectangleF rectangleF = masks[0].GetBounds();
 				bounds.Intersect(rectangleF);
 				graphicsPath1 = new GraphicsPath();

@@ -22,13 +22,13 @@ internal sealed class Shape
 	}
 
 	/// <summary>What the shape stands for.</summary>
-	public MaskTypes f()
+	public MaskTypes MaskType()
 	{
 		return this.maskType;
 	}
 
 	/// <summary>The shape's path, in the image's units.</summary>
-	public GraphicsPath h()
+	public GraphicsPath Path()
 	{
 		return this.path;
 	}

@@ -16,7 +16,7 @@ internal sealed class ShapeCollection : IEnumerable
 	}
 
 	/// <summary>The shape at the index.</summary>
-	public Shape a(int index)
+	public Shape GetShape(int index)
 	{
 		return (Shape)this.shapes[index];
 	}
