@@ -27,19 +27,19 @@ internal sealed class ElementModel
 	}
 
 	/// <summary>The image's shapes.</summary>
-	public ShapeCollection k()
+	public ShapeCollection Shapes()
 	{
 		return this.composite.Shapes;
 	}
 
 	/// <summary>A new set of masks, one a shape, all shown in the shapes' own colours.</summary>
-	public MaskState h()
+	public MaskState CreateMaskState()
 	{
 		return new MaskState(this.composite.Shapes);
 	}
 
 	/// <summary>Whether the image's effects stay out of the paths its masks are queried by.</summary>
-	public bool d()
+	public bool SeparatesEffects()
 	{
 		return this.composite.SeparateEffects;
 	}
@@ -47,7 +47,7 @@ internal sealed class ElementModel
 	/// <summary>
 	/// The image's own hit areas; it has none apart from the outline of the element showing it.
 	/// </summary>
-	public PathHitTarget[] c()
+	public PathHitTarget[] HitTargets()
 	{
 		return new PathHitTarget[0];
 	}
@@ -59,7 +59,7 @@ internal sealed class ElementModel
 	}
 
 	/// <summary>Fills each shown shape in its mask's colour.</summary>
-	public void a(ChartFX.WinForms.Internal.IGraphicsEx graphics, MaskState state)
+	public void Fill(ChartFX.WinForms.Internal.IGraphicsEx graphics, MaskState state)
 	{
 		foreach (Shape shape in this.composite.Shapes)
 		{
@@ -71,7 +71,7 @@ internal sealed class ElementModel
 	/// As the other overload, with the shadows limited to the clipper's path, which is in device
 	/// units.
 	/// </summary>
-	public void a(ChartFX.WinForms.Internal.IGraphicsEx graphics, MaskState state, Clipper clipper)
+	public void Fill(ChartFX.WinForms.Internal.IGraphicsEx graphics, MaskState state, Clipper clipper)
 	{
 		foreach (Shape shape in this.composite.Shapes)
 		{

@@ -41,13 +41,13 @@ internal class MaskedElement : ElementBase, IMaskable
 	{
 		this.color = color;
 		this.model = containerSizeInfo;
-		this.maskState = containerSizeInfo.h();
+		this.maskState = containerSizeInfo.CreateMaskState();
 		this.viewTransform = new ViewTransform(containerSizeInfo, nInnerState, useAiInnerBorders);
 		ArrayList arrayLists = new ArrayList();
-		bool flag = this.model.d();
-		for (int i = 0; i < this.model.k().Count; i++)
+		bool flag = this.model.SeparatesEffects();
+		for (int i = 0; i < this.model.Shapes().Count; i++)
 		{
-			Shape item = this.model.k().GetShape(i);
+			Shape item = this.model.Shapes().GetShape(i);
 			// When the model flag is set, special-effect shapes and shapes with no mask type are
 			// left out of the cached paths.
 			if (flag && ((item.MaskType() & MaskTypes.SpecialEffects) != 0 || item.MaskType() == 0))
@@ -85,7 +85,7 @@ internal class MaskedElement : ElementBase, IMaskable
 
 	private void AttachChildren()
 	{
-		this.children = this.model.c();
+		this.children = this.model.HitTargets();
 		PathHitTarget[] hitTargets = this.children;
 		for (int i = 0; i < hitTargets.Length; i++)
 		{
@@ -135,7 +135,7 @@ internal class MaskedElement : ElementBase, IMaskable
 			maskType = MaskTypes.Color;
 		}
 		System.Drawing.Drawing2D.GraphicsPath graphicsPath = new System.Drawing.Drawing2D.GraphicsPath();
-		foreach (Shape shape in this.model.k())
+		foreach (Shape shape in this.model.Shapes())
 		{
 			Mask item = this.GetMaskState().MaskOf(shape);
 			if (item == null)
@@ -256,11 +256,11 @@ internal class MaskedElement : ElementBase, IMaskable
 
 		if (this.clipper != null)
 		{
-			this.model.a(graphics, this.GetMaskState(), this.clipper);
+			this.model.Fill(graphics, this.GetMaskState(), this.clipper);
 		}
 		else
 		{
-			this.model.a(graphics, this.GetMaskState());
+			this.model.Fill(graphics, this.GetMaskState());
 		}
 		graphics.Restore(state);
 	}
