@@ -53,7 +53,7 @@ internal sealed class ElementModel
 	}
 
 	/// <summary>An element showing this image for the target, coloured by the colourable.</summary>
-	public ElementBase SetOrigin(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color)
+	public ElementBase CreateElement(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color)
 	{
 		return new MaskedElement(target, color, this);
 	}

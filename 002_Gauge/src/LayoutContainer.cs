@@ -41,7 +41,7 @@ internal sealed class LayoutContainer : ContainerNode
 		{
 			return;
 		}
-		MaskedElement layer = (MaskedElement)e.GetCanvas().GetCustomizableImage(this.composite).SetOrigin(this.target, this.color);
+		MaskedElement layer = (MaskedElement)e.GetCanvas().GetCustomizableImage(this.composite).CreateElement(this.target, this.color);
 		((IPathNode)layer).SetScaleLocation(this.region.Thickness / layer.ViewTransform().GetImageSize());
 		((IPathNode)layer).b(new PointF(this.region.Start, 0f));
 		layer.d(this.showLayers);

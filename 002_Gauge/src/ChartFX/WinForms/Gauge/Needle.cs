@@ -172,7 +172,7 @@ namespace ChartFX.WinForms.Gauge
 
 			// Dividing Size by the image size makes the drawing scale to the ratio regardless of
 			// the artwork dimensions, e.g. 0.95 over an image size of 2 gives 0.475.
-			MaskedElement image=(MaskedElement)e.GetCanvas().GetCustomizableImage(metaData.Image).SetOrigin(this,this);
+			MaskedElement image=(MaskedElement)e.GetCanvas().GetCustomizableImage(metaData.Image).CreateElement(this,this);
 			image.SetClipper(((Gauge)this.RelatedGauge).ShadowProvider);
 			this.RootNode.GetElementCollection().Add(image);
 			((IPathNode)image).SetScaleLocation(this.Size/image.ViewTransform().GetImageSize());

@@ -96,7 +96,7 @@ namespace ChartFX.WinForms.Gauge
 			MetaDataRadialCap metaData=ResourceLibrary.Current.GetMetaDataRadialCap(this.Style);
 
 			ElementModel gi=e.GetCanvas().GetCustomizableImage(metaData.Image);
-			MaskedElement giCap=(MaskedElement)gi.SetOrigin(this,this);
+			MaskedElement giCap=(MaskedElement)gi.CreateElement(this,this);
 			this.RootNode.GetElementCollection().Add(giCap);
 			((IPathNode)giCap).SetScaleLocation(this._Size);
 			giCap.SetClipper(((Gauge)this.RelatedGauge).ShadowProvider);
@@ -113,7 +113,7 @@ namespace ChartFX.WinForms.Gauge
 					// unrotated copy, so highlights stay fixed while the cap turns.
 					giCap.GetMaskState().SetMaskDataShowState(MaskTypes.LightEffect,false);
 
-					MaskedElement giCap2=(MaskedElement)gi.SetOrigin(this,this);
+					MaskedElement giCap2=(MaskedElement)gi.CreateElement(this,this);
 					((IPathNode)giCap2).SetParalelMove(Offset.Empty);
 					((IPathNode)giCap2).SetScaleLocation(giCap.GetScale());
 					giCap2.GetMaskState().SetMaskDataShowState(MaskTypes.LightEffect,true);
