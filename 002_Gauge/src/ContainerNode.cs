@@ -102,7 +102,7 @@ internal class ContainerNode : IPathNode
 	}
 
 	/// <summary>The nodes among the items.</summary>
-	public IPathNode[] d()
+	public IPathNode[] ChildNodes()
 	{
 		ArrayList nodes = new ArrayList();
 		foreach (object item in this.items)
@@ -162,7 +162,7 @@ internal class ContainerNode : IPathNode
 		{
 			this.Update(this, e);
 		}
-		foreach (IPathNode node in this.d())
+		foreach (IPathNode node in this.ChildNodes())
 		{
 			node.a(e);
 		}

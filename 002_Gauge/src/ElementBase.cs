@@ -47,25 +47,25 @@ internal abstract class ElementBase : IPathNode, IDisposable
 	}
 
 	/// <summary>The hit-test target the element stands for.</summary>
-	public IHitTestTarget l()
+	public IHitTestTarget Target()
 	{
 		return this.target;
 	}
 
 	/// <summary>Shows or hides the element.</summary>
-	public void d(bool value)
+	public void SetVisible(bool value)
 	{
 		this.visible = value;
 	}
 
 	/// <summary>Whether the element is shown.</summary>
-	public bool z()
+	public bool IsVisible()
 	{
 		return this.visible;
 	}
 
 	/// <summary>The object attached to the element.</summary>
-	public object y()
+	public object Tag()
 	{
 		return this.tag;
 	}

@@ -20,12 +20,12 @@ internal sealed class HitBounds
 
 	public void Hide()
 	{
-		this.element.d(false);
+		this.element.SetVisible(false);
 	}
 
 	public bool IsVisible()
 	{
-		if (this.element.z() && this.bounds.Width > 0f)
+		if (this.element.IsVisible() && this.bounds.Width > 0f)
 		{
 			return this.bounds.Height > 0f;
 		}
@@ -34,12 +34,12 @@ internal sealed class HitBounds
 
 	public object Tag()
 	{
-		return this.element.y();
+		return this.element.Tag();
 	}
 
 	public ChartFX.WinForms.Gauge.HitDetection.IHitTestTarget Target()
 	{
-		return this.element.l();
+		return this.element.Target();
 	}
 
 	public override string ToString()

@@ -29,7 +29,7 @@ internal sealed class LayoutContainer : ContainerNode
 	}
 
 	/// <summary>Whether the layers are drawn.</summary>
-	public void a(bool value)
+	public void ShowLayers(bool value)
 	{
 		this.showLayers = value;
 	}
@@ -44,7 +44,7 @@ internal sealed class LayoutContainer : ContainerNode
 		MaskedElement layer = (MaskedElement)e.GetCanvas().GetCustomizableImage(this.composite).CreateElement(this.target, this.color);
 		((IPathNode)layer).SetScaleLocation(this.region.Thickness / layer.ViewTransform().GetImageSize());
 		((IPathNode)layer).b(new PointF(this.region.Start, 0f));
-		layer.d(this.showLayers);
+		layer.SetVisible(this.showLayers);
 		this.AddNode(layer);
 	}
 }

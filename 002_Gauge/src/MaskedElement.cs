@@ -89,7 +89,7 @@ internal class MaskedElement : ElementBase, IMaskable
 		PathHitTarget[] hitTargets = this.children;
 		for (int i = 0; i < hitTargets.Length; i++)
 		{
-			hitTargets[i].SetTarget(this.l());
+			hitTargets[i].SetTarget(this.Target());
 		}
 	}
 

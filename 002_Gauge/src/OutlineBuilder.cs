@@ -24,10 +24,10 @@ internal class OutlineBuilder
 	public GraphicsPath BuildClippedPath(float valorSpessore, DigitalUpdateEventArgs tipo)
 	{
 		LayoutContainer container = new LayoutContainer(null, null, this.composite, new OutlineBuilder.ScaledGeometry(valorSpessore, this.costente));
-		container.a(false);
+		container.ShowLayers(false);
 		((IPathNode)container).a(tipo);
 		GraphicsPath graphicsPath = new GraphicsPath();
-		foreach (IPathNode layer in container.d())
+		foreach (IPathNode layer in container.ChildNodes())
 		{
 			if (!(layer is MaskedElement))
 			{
