@@ -120,7 +120,7 @@ internal class ContainerNode : IPathNode
 		GraphicsState state = graphics.Save();
 		using (Matrix matrix = new Matrix())
 		{
-			((IPathNode)this).a(matrix);
+			((IPathNode)this).ApplyPlacement(matrix);
 			graphics.MultiplyTransform(matrix, MatrixOrder.Prepend);
 		}
 		for (int current = (int)RenderLayer.Background; current <= (int)RenderLayer.Foreground; current++)
@@ -156,7 +156,7 @@ internal class ContainerNode : IPathNode
 	}
 
 	/// <summary>Raises Update, then brings the child nodes up to date.</summary>
-	void IPathNode.a(DigitalUpdateEventArgs e)
+	void IPathNode.Refresh(DigitalUpdateEventArgs e)
 	{
 		if (this.Update != null)
 		{
@@ -164,11 +164,11 @@ internal class ContainerNode : IPathNode
 		}
 		foreach (IPathNode node in this.ChildNodes())
 		{
-			node.a(e);
+			node.Refresh(e);
 		}
 	}
 
-	void IPathNode.a(Matrix matrix)
+	void IPathNode.ApplyPlacement(Matrix matrix)
 	{
 		matrix.Translate(this.offset.X, this.offset.Y);
 		matrix.Rotate(this.move.Y);
@@ -176,12 +176,12 @@ internal class ContainerNode : IPathNode
 		matrix.Scale(this.scale, this.scale);
 	}
 
-	void IPathNode.a(float value)
+	void IPathNode.SetScale(float value)
 	{
 		this.scale = value;
 	}
 
-	void IPathNode.b(PointF value)
+	void IPathNode.SetOffset(PointF value)
 	{
 		this.offset = value;
 	}

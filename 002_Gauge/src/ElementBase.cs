@@ -113,7 +113,7 @@ internal abstract class ElementBase : IPathNode, IDisposable
 		GraphicsState state = graphics.Save();
 		using (Matrix matrix = new Matrix())
 		{
-			((IPathNode)this).a(matrix);
+			((IPathNode)this).ApplyPlacement(matrix);
 			graphics.MultiplyTransform(matrix, MatrixOrder.Prepend);
 		}
 		this.Draw(graphics);
@@ -135,7 +135,7 @@ internal abstract class ElementBase : IPathNode, IDisposable
 		this.layer = value;
 	}
 
-	void IPathNode.a(DigitalUpdateEventArgs e)
+	void IPathNode.Refresh(DigitalUpdateEventArgs e)
 	{
 	}
 
@@ -143,7 +143,7 @@ internal abstract class ElementBase : IPathNode, IDisposable
 	/// Offset first, then the turn along the scale, the move across it and the scale factor, so the
 	/// element's own units are scaled before they are turned and moved.
 	/// </summary>
-	void IPathNode.a(Matrix matrix)
+	void IPathNode.ApplyPlacement(Matrix matrix)
 	{
 		matrix.Translate(this.offset.X, this.offset.Y);
 		matrix.Rotate(this.move.Y);
@@ -151,12 +151,12 @@ internal abstract class ElementBase : IPathNode, IDisposable
 		matrix.Scale(this.scale, this.scale);
 	}
 
-	void IPathNode.a(float value)
+	void IPathNode.SetScale(float value)
 	{
 		this.scale = value;
 	}
 
-	void IPathNode.b(PointF value)
+	void IPathNode.SetOffset(PointF value)
 	{
 		this.offset = value;
 	}

@@ -11,11 +11,11 @@ internal interface IPathNode
 	void SetParalelMove(Offset move);
 	void SetChildrenOrder(RenderLayer layer);
 	/// <summary>Brings the node up to date for the paint described by e.</summary>
-	void a(DigitalUpdateEventArgs e);
+	void Refresh(DigitalUpdateEventArgs e);
 	/// <summary>Appends the node's own placement to the matrix.</summary>
-	void a(Matrix matrix);
+	void ApplyPlacement(Matrix matrix);
 	/// <summary>Sets the scale factor.</summary>
-	void a(float scale);
+	void SetScale(float scale);
 	/// <summary>Sets the plain offset, in the units of the parent.</summary>
-	void b(PointF offset);
+	void SetOffset(PointF offset);
 }

@@ -43,7 +43,7 @@ internal sealed class LayoutContainer : ContainerNode
 		}
 		MaskedElement layer = (MaskedElement)e.GetCanvas().GetCustomizableImage(this.composite).CreateElement(this.target, this.color);
 		((IPathNode)layer).SetScaleLocation(this.region.Thickness / layer.ViewTransform().GetImageSize());
-		((IPathNode)layer).b(new PointF(this.region.Start, 0f));
+		((IPathNode)layer).SetOffset(new PointF(this.region.Start, 0f));
 		layer.SetVisible(this.showLayers);
 		this.AddNode(layer);
 	}

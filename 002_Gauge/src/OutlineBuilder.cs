@@ -25,7 +25,7 @@ internal class OutlineBuilder
 	{
 		LayoutContainer container = new LayoutContainer(null, null, this.composite, new OutlineBuilder.ScaledGeometry(valorSpessore, this.costente));
 		container.ShowLayers(false);
-		((IPathNode)container).a(tipo);
+		((IPathNode)container).Refresh(tipo);
 		GraphicsPath graphicsPath = new GraphicsPath();
 		foreach (IPathNode layer in container.ChildNodes())
 		{
@@ -59,7 +59,7 @@ internal class OutlineBuilder
 			// Cloned so the transform below never alters the mask path the layer still owns.
 			GraphicsPath graphicsPath2 = (GraphicsPath)graphicsPath1.Clone();
 			System.Drawing.Drawing2D.Matrix matrix = new System.Drawing.Drawing2D.Matrix();
-			((IPathNode)vectorialLayer).a(matrix);
+			((IPathNode)vectorialLayer).ApplyPlacement(matrix);
 			graphicsPath2.Transform(matrix);
 			// Passing false keeps each layer's outline as its own figure instead of joining it to
 			// the previous one.

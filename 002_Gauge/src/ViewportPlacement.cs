@@ -26,7 +26,7 @@ internal partial class ViewportPlacement
 
 	public void ApplyTo(MaskedElement visualLayer)
 	{
-		((IPathNode)visualLayer).a(this.scale);
-		((IPathNode)visualLayer).b(this.offset);
+		((IPathNode)visualLayer).SetScale(this.scale);
+		((IPathNode)visualLayer).SetOffset(this.offset);
 	}
 }

@@ -103,7 +103,7 @@ namespace ChartFX.WinForms.Gauge
 			this.RootNode.Insert(this.alignerElement);
 			RectangleF bounds = this.AlignedBounds;
 			PointF anchor = this.RelatedGauge.RenderingSystem.TransformPoint(this.layout.AnchorPoint);
-			((IPathNode)this.RootNode).b(new PointF(anchor.X - (bounds.X + bounds.Width / 2f), anchor.Y - (bounds.Y + bounds.Height / 2f)));
+			((IPathNode)this.RootNode).SetOffset(new PointF(anchor.X - (bounds.X + bounds.Width / 2f), anchor.Y - (bounds.Y + bounds.Height / 2f)));
 			((IPathNode)this.RootNode).SetParalelMove(new Offset(0f, this.AppliedAngle));
 		}
 

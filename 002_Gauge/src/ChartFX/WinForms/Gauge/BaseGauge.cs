@@ -147,7 +147,7 @@ namespace ChartFX.WinForms.Gauge
 			this.DropRenderingSystem();
 			RenderingSystem system = this.RenderingSystem;
 			ContainerNode tree = this.BuildTree();
-			((IPathNode)tree).a(new DigitalUpdateEventArgs(new GaugeCanvas(), this.ClientSize.Width));
+			((IPathNode)tree).Refresh(new DigitalUpdateEventArgs(new GaugeCanvas(), this.ClientSize.Width));
 			this.ArrangeTree(tree);
 			e.Graphics.SmoothingMode = SmoothingMode.AntiAlias;
 			using (Matrix matrix = system.GetMatrix())

@@ -97,7 +97,7 @@ namespace ChartFX.WinForms.Gauge
 		{
 			RectangleF bounds = this.appearance.AlignedBounds;
 			PointF anchor = this.RenderingSystem.TransformPoint(this.appearance.Layout.AnchorPoint);
-			((IPathNode)this.appearance.RootNode).b(new PointF(anchor.X - (bounds.X + bounds.Width / 2f), anchor.Y - (bounds.Y + bounds.Height / 2f)));
+			((IPathNode)this.appearance.RootNode).SetOffset(new PointF(anchor.X - (bounds.X + bounds.Width / 2f), anchor.Y - (bounds.Y + bounds.Height / 2f)));
 		}
 
 		/// <summary>
@@ -108,8 +108,8 @@ namespace ChartFX.WinForms.Gauge
 		{
 			this.SetRenderingSystem(PanelRenderingSystemFactory.Create(viewSize));
 			ContainerNode tree = this.BuildTree();
-			((IPathNode)tree).a(e);
-			((IPathNode)this.appearance.RootNode).b(PointF.Empty);
+			((IPathNode)tree).Refresh(e);
+			((IPathNode)this.appearance.RootNode).SetOffset(PointF.Empty);
 			this.SetRenderingSystem(null);
 			return tree;
 		}
