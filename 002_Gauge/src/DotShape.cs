@@ -17,6 +17,6 @@ internal sealed class DotShape : ElementBase
 
 	protected override void Draw(ChartFX.WinForms.Internal.IGraphicsEx graphics)
 	{
-		GaugeHeaderSerializer.b(graphics, this.location, this.crossWidth, this.color);
+		GaugeHeaderSerializer.DrawCross(graphics, this.location, this.crossWidth, this.color);
 	}
 }

@@ -4,7 +4,7 @@ using System.Drawing;
 internal static class GaugeHeaderSerializer
 {
 	/// <summary>Draws a cross of the given width centred on the point.</summary>
-	public static void b(ChartFX.WinForms.Internal.IGraphicsEx graphics, PointF location, float crossWidth, Color color)
+	public static void DrawCross(ChartFX.WinForms.Internal.IGraphicsEx graphics, PointF location, float crossWidth, Color color)
 	{
 		float half = crossWidth / 2f;
 		using (Pen pen = new Pen(color, crossWidth / 10f))
