@@ -4,8 +4,8 @@ using ChartFX.WinForms.Gauge.VectorialEngine;
 internal interface IMaskable
 {
 	/// <summary>Shows or hides the shapes of the type.</summary>
-	void a(MaskTypes mType, bool bValue);
+	void SetMask(MaskTypes mType, bool bValue);
 
 	/// <summary>Shows or hides the shapes of the type.</summary>
-	void b(MaskTypes mType, bool bValue);
+	void ApplyMask(MaskTypes mType, bool bValue);
 }

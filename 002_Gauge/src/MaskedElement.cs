@@ -68,7 +68,7 @@ internal class MaskedElement : ElementBase, IMaskable
 		this.maskState.SetMaskDataShowState(mType, bValue);
 	}
 
-	void IMaskable.a(MaskTypes mType, bool bValue)
+	void IMaskable.SetMask(MaskTypes mType, bool bValue)
 	{
 		this.SetMask(mType, bValue);
 	}
@@ -78,7 +78,7 @@ internal class MaskedElement : ElementBase, IMaskable
 		this.maskState.SetMaskDataShowState(mType, bValue);
 	}
 
-	void IMaskable.b(MaskTypes mType, bool bValue)
+	void IMaskable.ApplyMask(MaskTypes mType, bool bValue)
 	{
 		this.ApplyMask(mType, bValue);
 	}
