@@ -26,23 +26,23 @@ internal class MaskedElement : ElementBase, IMaskable
 
 	private PathHitTarget[] children;
 
-	public MaskedElement(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color, ElementModel containerSizeInfo, Orientation2 nInnerState)
-		: this(target, color, containerSizeInfo, nInnerState, Alignment.Near)
+	public MaskedElement(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color, ElementModel model, Orientation2 orientation)
+		: this(target, color, model, orientation, Alignment.Near)
 	{
 	}
 
-	public MaskedElement(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color, ElementModel containerSizeInfo)
-		: this(target, color, containerSizeInfo, Orientation2.Horizontal)
+	public MaskedElement(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color, ElementModel model)
+		: this(target, color, model, Orientation2.Horizontal)
 	{
 	}
 
-	public MaskedElement(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color, ElementModel containerSizeInfo, Orientation2 nInnerState, Alignment useAiInnerBorders)
+	public MaskedElement(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color, ElementModel model, Orientation2 orientation, Alignment alignment)
 		: base(target)
 	{
 		this.color = color;
-		this.model = containerSizeInfo;
-		this.maskState = containerSizeInfo.CreateMaskState();
-		this.viewTransform = new ViewTransform(containerSizeInfo, nInnerState, useAiInnerBorders);
+		this.model = model;
+		this.maskState = model.CreateMaskState();
+		this.viewTransform = new ViewTransform(model, orientation, alignment);
 		ArrayList arrayLists = new ArrayList();
 		bool flag = this.model.SeparatesEffects();
 		for (int i = 0; i < this.model.Shapes().Count; i++)
@@ -107,13 +107,13 @@ internal class MaskedElement : ElementBase, IMaskable
 	/// Takes ownership of the new clipper and disposes the previous one, so a clipper must not be
 	/// shared between elements.
 	/// </summary>
-	public void SetClipper(Clipper coordsConverter)
+	public void SetClipper(Clipper clipper)
 	{
 		if (this.clipper != null)
 		{
 			this.clipper.Dispose();
 		}
-		this.clipper = coordsConverter;
+		this.clipper = clipper;
 	}
 
 	public MaskState GetMaskState()

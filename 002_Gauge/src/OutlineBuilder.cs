@@ -6,14 +6,14 @@ using System.Drawing.Drawing2D;
 
 internal class OutlineBuilder
 {
-	private IRegion costente;
+	private IRegion region;
 
 	private MetaDataComposite composite;
 
 	public OutlineBuilder(MetaDataComposite visual, IRegion parameters)
 	{
 		this.composite = visual;
-		this.costente = parameters;
+		this.region = parameters;
 	}
 
 	/// <summary>
@@ -21,11 +21,11 @@ internal class OutlineBuilder
 	/// with the outline inset applied; other node kinds are skipped. Returns an empty path when no
 	/// MaskedElement is present.
 	/// </summary>
-	public GraphicsPath BuildClippedPath(float valorSpessore, DigitalUpdateEventArgs tipo)
+	public GraphicsPath BuildClippedPath(float thickness, DigitalUpdateEventArgs e)
 	{
-		LayoutContainer container = new LayoutContainer(null, null, this.composite, new OutlineBuilder.ScaledGeometry(valorSpessore, this.costente));
+		LayoutContainer container = new LayoutContainer(null, null, this.composite, new OutlineBuilder.ScaledGeometry(thickness, this.region));
 		container.ShowLayers(false);
-		((IPathNode)container).Refresh(tipo);
+		((IPathNode)container).Refresh(e);
 		GraphicsPath graphicsPath = new GraphicsPath();
 		foreach (IPathNode layer in container.ChildNodes())
 		{

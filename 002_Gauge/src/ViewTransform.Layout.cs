@@ -7,18 +7,18 @@ internal partial class ViewTransform
 	/// Maps the image's units so that its pivot lands on the origin and its width spans BaseScale;
 	/// a vertical image is then turned a quarter and a far-aligned one mirrored.
 	/// </summary>
-	private void Initialize(ElementModel metaData, Orientation2 nInnerState, Alignment useAiInnerBorders)
+	private void Initialize(ElementModel metaData, Orientation2 orientation, Alignment alignment)
 	{
-		this.miraOut = metaData.Size;
+		this.imageSize = metaData.Size;
 		this.offset = metaData.Pivot;
-		float factor = this.BaseScale() / this.miraOut.Width;
+		float factor = this.BaseScale() / this.imageSize.Width;
 		this.transform.Scale(factor, factor);
 		this.transform.Translate(-this.offset.X, -this.offset.Y);
-		if (nInnerState == Orientation2.Vertical)
+		if (orientation == Orientation2.Vertical)
 		{
 			this.transform.Rotate(-90f, MatrixOrder.Append);
 		}
-		if (useAiInnerBorders == Alignment.Far)
+		if (alignment == Alignment.Far)
 		{
 			this.transform.Scale(-1f, 1f, MatrixOrder.Append);
 		}

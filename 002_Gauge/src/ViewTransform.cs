@@ -4,7 +4,7 @@ using System.Drawing.Drawing2D;
 
 internal partial class ViewTransform : IDisposable
 {
-	private SizeF miraOut;
+	private SizeF imageSize;
 
 	private PointF offset;
 
@@ -15,15 +15,15 @@ internal partial class ViewTransform : IDisposable
 	{
 	}
 
-	public ViewTransform(ElementModel metaData, Orientation2 nInnerState)
-		: this(metaData, nInnerState, Alignment.Near)
+	public ViewTransform(ElementModel metaData, Orientation2 orientation)
+		: this(metaData, orientation, Alignment.Near)
 	{
 	}
 
-	public ViewTransform(ElementModel metaData, Orientation2 nInnerState, Alignment useAiInnerBorders)
+	public ViewTransform(ElementModel metaData, Orientation2 orientation, Alignment alignment)
 	{
 		this.transform = new System.Drawing.Drawing2D.Matrix();
-		this.Initialize(metaData, nInnerState, useAiInnerBorders);
+		this.Initialize(metaData, orientation, alignment);
 	}
 
 	public void Dispose()
@@ -49,7 +49,7 @@ internal partial class ViewTransform : IDisposable
 	/// </summary>
 	public float Aspect()
 	{
-		return this.BaseScale() * this.miraOut.Height / this.miraOut.Width;
+		return this.BaseScale() * this.imageSize.Height / this.imageSize.Width;
 	}
 
 	/// <summary>
@@ -58,12 +58,12 @@ internal partial class ViewTransform : IDisposable
 	/// </summary>
 	public float BottomSpace()
 	{
-		return (this.miraOut.Height - this.offset.Y) * this.Aspect() / this.miraOut.Height;
+		return (this.imageSize.Height - this.offset.Y) * this.Aspect() / this.imageSize.Height;
 	}
 
 	public float TopSpace()
 	{
-		return this.offset.Y * this.Aspect() / this.miraOut.Height;
+		return this.offset.Y * this.Aspect() / this.imageSize.Height;
 	}
 
 	/// <summary>
@@ -72,11 +72,11 @@ internal partial class ViewTransform : IDisposable
 	/// </summary>
 	public float LeftSpace()
 	{
-		return this.offset.X * this.BaseScale() / this.miraOut.Width;
+		return this.offset.X * this.BaseScale() / this.imageSize.Width;
 	}
 
 	public float RightSpace()
 	{
-		return (this.miraOut.Width - this.offset.X) * this.BaseScale() / this.miraOut.Width;
+		return (this.imageSize.Width - this.offset.X) * this.BaseScale() / this.imageSize.Width;
 	}
 }

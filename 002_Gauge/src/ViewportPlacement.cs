@@ -7,8 +7,8 @@ internal partial class ViewportPlacement
 
 	private readonly float scale;
 
-	public ViewportPlacement(ViewTransform containerSizeInfo, SizeF outerSize)
-		: this(containerSizeInfo, outerSize, 0f)
+	public ViewportPlacement(ViewTransform transform, SizeF outerSize)
+		: this(transform, outerSize, 0f)
 	{
 	}
 
