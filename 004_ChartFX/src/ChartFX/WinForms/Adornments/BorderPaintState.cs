@@ -6,30 +6,30 @@ namespace ChartFX.WinForms.Adornments
 	internal struct BorderPaintState
 	{
 		// The y the horizontal edge hangs from: the top of the interior, then its bottom.
-		internal int a;
+		internal int EdgeY;
 		// The height taken by the top edge and the left side.
-		internal int b;
+		internal int TopHeight;
 		// The three pieces of the top edge (corner, middle, corner).
-		internal BorderRegion c;
-		internal BorderRegion d;
-		internal BorderRegion e;
+		internal BorderRegion TopStart;
+		internal BorderRegion TopMiddle;
+		internal BorderRegion TopEnd;
 		// The three pieces of the bottom edge.
-		internal BorderRegion f;
-		internal BorderRegion g;
-		internal BorderRegion h;
+		internal BorderRegion BottomStart;
+		internal BorderRegion BottomMiddle;
+		internal BorderRegion BottomEnd;
 		// The left and the right side.
-		internal BorderRegion i;
-		internal BorderRegion j;
-		internal BorderFlags k;
+		internal BorderRegion LeftSide;
+		internal BorderRegion RightSide;
+		internal BorderFlags Flags;
 		// The back color and the external color.
-		internal Color l;
-		internal Color m;
+		internal Color BackColor;
+		internal Color ExternalColor;
 		// The widest left and right corner pieces seen.
-		internal int o;
-		internal int p;
+		internal int LeftCornerWidth;
+		internal int RightCornerWidth;
 		// The extent of the top edge, the lowest a bottom piece may rise to.
-		internal int q;
+		internal int TopExtent;
 		// The extent of the bottom edge.
-		internal int cg;
+		internal int BottomExtent;
 	}
 }

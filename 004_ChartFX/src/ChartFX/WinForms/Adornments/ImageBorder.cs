@@ -203,9 +203,9 @@ namespace ChartFX.WinForms.Adornments {
 			bool isBottom = (wkFlagsVEw & BorderRegion.c) != 0;
 			int w = szEw.Width;
 			int h = szEw.Height;
-			int y0 = prms.a;
+			int y0 = prms.EdgeY;
 			Rectangle rc = new Rectangle(interiorRect.Left, y0, w, h);
-			int minY = prms.q;
+			int minY = prms.TopExtent;
 			Bitmap bitmapTemp = null;
 			IGraphicsEx gxOld = null;
 			Point ptTarget = rc.Location;
@@ -226,7 +226,7 @@ namespace ChartFX.WinForms.Adornments {
 			}
 			if (isBottom) {
 				// Bottom pieces hang up from the baseline y0 but never rise above minY. For the
-				// bottom edge, minY is the top edge's extent stored in prms.q.
+				// bottom edge, minY is the top edge's extent stored in prms.TopExtent.
 				rc.Y = Math.Max(y0 - szEw.Height, minY);
 			}
 			frm.DrawPiece(paintInfo.gx, wkFlagsVEw, ref rc);
@@ -249,10 +249,10 @@ namespace ChartFX.WinForms.Adornments {
 			upperExtension = h;
 			lowerExtension = szSw.Height;
 			// PaintFrame sets this flag when it fills. The widest corner widths seen are kept in
-			// prms.o and prms.p.
-			if ((prms.k & BorderFlags.b) != 0) {
-				prms.o = Math.Max(prms.o, w);
-				prms.p = Math.Max(prms.p, szSw.Width);
+			// prms.LeftCornerWidth and prms.RightCornerWidth.
+			if ((prms.Flags & BorderFlags.b) != 0) {
+				prms.LeftCornerWidth = Math.Max(prms.LeftCornerWidth, w);
+				prms.RightCornerWidth = Math.Max(prms.RightCornerWidth, szSw.Width);
 			}
 			if (gxOld != null) {
 				if (isBottom) {
@@ -540,25 +540,25 @@ namespace ChartFX.WinForms.Adornments {
 			Rectangle frameRect = new Rectangle(0, 0, 0, 0);
 
 			frm.ClampToEmpty(ref interiorRect, loader);
-			PaintHorizontalEdge(ref paintInfo, ref interiorRect, ref prms, prms.c, prms.d, prms.e, out xExt, out yExt);
+			PaintHorizontalEdge(ref paintInfo, ref interiorRect, ref prms, prms.TopStart, prms.TopMiddle, prms.TopEnd, out xExt, out yExt);
 			// The top edge's extent becomes the lower bound (minY) for the bottom edge's pieces.
-			prms.q = Math.Max(xExt, yExt);
+			prms.TopExtent = Math.Max(xExt, yExt);
 			frameRect.X = interiorRect.Left;
 			frameRect.Y = interiorRect.Top + xExt;
 			// The left side fills the height between the top corner and the bottom corner piece.
-			frameRect.Height = interiorRect.Height - (xExt + frm.MeasurePiece(prms.f).Height);
+			frameRect.Height = interiorRect.Height - (xExt + frm.MeasurePiece(prms.BottomStart).Height);
 			int wW;
-			wW = PaintSideBorder(ref paintInfo, ref frameRect, xExt, prms.i, ref prms);
+			wW = PaintSideBorder(ref paintInfo, ref frameRect, xExt, prms.LeftSide, ref prms);
 			frameRect.X = interiorRect.Right;
 			frameRect.Y = interiorRect.Top + yExt;
-			frameRect.Height = interiorRect.Height - (yExt + frm.MeasurePiece(prms.h).Height);
-			PaintSideBorder(ref paintInfo, ref frameRect, xExt, prms.j, ref prms);
+			frameRect.Height = interiorRect.Height - (yExt + frm.MeasurePiece(prms.BottomEnd).Height);
+			PaintSideBorder(ref paintInfo, ref frameRect, xExt, prms.RightSide, ref prms);
 			xExt += wW;
 			// After this line, the bottom edge hangs from interiorRect.Bottom instead of the top.
-			prms.b = xExt;
-			prms.a = interiorRect.Bottom;
-			PaintHorizontalEdge(ref paintInfo, ref interiorRect, ref prms, prms.f, prms.g, prms.h, out xExt, out yExt);
-			prms.cg = Math.Max(xExt, yExt);
+			prms.TopHeight = xExt;
+			prms.EdgeY = interiorRect.Bottom;
+			PaintHorizontalEdge(ref paintInfo, ref interiorRect, ref prms, prms.BottomStart, prms.BottomMiddle, prms.BottomEnd, out xExt, out yExt);
+			prms.BottomExtent = Math.Max(xExt, yExt);
 		}
 
 		private void PaintBackground(ref AdornmentInfo adornmentInfo, ref PaintInfo paintInfo, ref Rectangle rectContent, bool fMask) {
@@ -636,19 +636,19 @@ namespace ChartFX.WinForms.Adornments {
 			adornmentInfo.rBack = rcBack;
 
 			BorderPaintState prms = default(BorderPaintState);
-			prms.k = 0;
-			prms.b = 0;
-			prms.a = rectContent.Top;
-			prms.l = adornmentInfo.clrBack;
-			prms.m = adornmentInfo.clrExternal;
-			prms.c = BorderRegion.al;
-			prms.d = BorderRegion.am;
-			prms.e = BorderRegion.an;
-			prms.f = BorderRegion.aq;
-			prms.g = BorderRegion.ar;
-			prms.h = BorderRegion.@as;
-			prms.i = BorderRegion.ao;
-			prms.j = BorderRegion.ap;
+			prms.Flags = 0;
+			prms.TopHeight = 0;
+			prms.EdgeY = rectContent.Top;
+			prms.BackColor = adornmentInfo.clrBack;
+			prms.ExternalColor = adornmentInfo.clrExternal;
+			prms.TopStart = BorderRegion.al;
+			prms.TopMiddle = BorderRegion.am;
+			prms.TopEnd = BorderRegion.an;
+			prms.BottomStart = BorderRegion.aq;
+			prms.BottomMiddle = BorderRegion.ar;
+			prms.BottomEnd = BorderRegion.@as;
+			prms.LeftSide = BorderRegion.ao;
+			prms.RightSide = BorderRegion.ap;
 			PaintBorder(ref paintInfo, ref rectContent, ref prms);
 
 			if (fMask && adornmentInfo.host != null && loader.Parts != null) {
@@ -833,25 +833,25 @@ namespace ChartFX.WinForms.Adornments {
 			}
 
 			BorderPaintState prms = default(BorderPaintState);
-			prms.k = BorderFlags.a;
+			prms.Flags = BorderFlags.a;
 			// Filling is needed only when the back color differs from the external color and is
 			// not transparent.
 			bool fFill = adornmentInfo.clrBack != adornmentInfo.clrExternal && adornmentInfo.clrBack != Color.Transparent;
 			if (fFill) {
-				prms.k |= BorderFlags.b;
+				prms.Flags |= BorderFlags.b;
 			}
-			prms.b = 0;
-			prms.a = rectangle.Top;
-			prms.l = adornmentInfo.clrBack;
-			prms.m = adornmentInfo.clrExternal;
-			prms.c = BorderRegion.az;
-			prms.d = top;
-			prms.e = BorderRegion.a0;
-			prms.f = BorderRegion.a1;
-			prms.g = bottom;
-			prms.h = BorderRegion.a2;
-			prms.i = left;
-			prms.j = right;
+			prms.TopHeight = 0;
+			prms.EdgeY = rectangle.Top;
+			prms.BackColor = adornmentInfo.clrBack;
+			prms.ExternalColor = adornmentInfo.clrExternal;
+			prms.TopStart = BorderRegion.az;
+			prms.TopMiddle = top;
+			prms.TopEnd = BorderRegion.a0;
+			prms.BottomStart = BorderRegion.a1;
+			prms.BottomMiddle = bottom;
+			prms.BottomEnd = BorderRegion.a2;
+			prms.LeftSide = left;
+			prms.RightSide = right;
 			if (fFill) {
 				Rectangle[] parts = frm.PlaceSegments(loader.Edges, rectangle);
 
