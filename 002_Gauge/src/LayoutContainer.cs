@@ -21,7 +21,7 @@ internal sealed class LayoutContainer : ContainerNode
 
 	public LayoutContainer(IHitTestTarget target, IColorable color, MetaDataComposite composite, IRegion region)
 	{
-		this.target = target != null ? target : HitTargets.aiv;
+		this.target = target != null ? target : HitTargets.None;
 		this.color = color != null ? color : new SolidColor(Color.Empty);
 		this.composite = composite;
 		this.region = region;

@@ -4,7 +4,7 @@ namespace ChartFX.WinForms.Gauge.HitDetection
 	internal static class HitTargets
 	{
 		/// <summary>The target of drawing that a hit test passes through.</summary>
-		public static readonly IHitTestTarget aiv = new NoTarget();
+		public static readonly IHitTestTarget None = new NoTarget();
 
 		private sealed class NoTarget : IHitTestTarget
 		{
