@@ -18,7 +18,7 @@ internal sealed class FilledRectangle : ElementBase
 	/// Convenience overload for a plain colour with a fixed hit-test target.
 	/// </summary>
 	public FilledRectangle(RectangleF toBeDrawn, Color color)
-		: this(toBeDrawn, (IHitTestTarget)HitTargets.None, new SolidColor(color))
+		: this(toBeDrawn, HitTargets.None, new SolidColor(color))
 	{
 	}
 
