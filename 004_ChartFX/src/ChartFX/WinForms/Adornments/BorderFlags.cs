@@ -7,8 +7,8 @@ namespace ChartFX.WinForms.Adornments
 	internal enum BorderFlags
 	{
 		// The inner frame (facet) is painted rather than the outer border.
-		a = 0x1,
+		Facet = 0x1,
 		// The frame's interior is filled, so the widest corner pieces are kept.
-		b = 0x2,
+		Fill = 0x2,
 	}
 }

@@ -250,7 +250,7 @@ namespace ChartFX.WinForms.Adornments {
 			lowerExtension = szSw.Height;
 			// PaintFrame sets this flag when it fills. The widest corner widths seen are kept in
 			// prms.LeftCornerWidth and prms.RightCornerWidth.
-			if ((prms.Flags & BorderFlags.b) != 0) {
+			if ((prms.Flags & BorderFlags.Fill) != 0) {
 				prms.LeftCornerWidth = Math.Max(prms.LeftCornerWidth, w);
 				prms.RightCornerWidth = Math.Max(prms.RightCornerWidth, szSw.Width);
 			}
@@ -833,12 +833,12 @@ namespace ChartFX.WinForms.Adornments {
 			}
 
 			BorderPaintState prms = default(BorderPaintState);
-			prms.Flags = BorderFlags.a;
+			prms.Flags = BorderFlags.Facet;
 			// Filling is needed only when the back color differs from the external color and is
 			// not transparent.
 			bool fFill = adornmentInfo.clrBack != adornmentInfo.clrExternal && adornmentInfo.clrBack != Color.Transparent;
 			if (fFill) {
-				prms.Flags |= BorderFlags.b;
+				prms.Flags |= BorderFlags.Fill;
 			}
 			prms.TopHeight = 0;
 			prms.EdgeY = rectangle.Top;
