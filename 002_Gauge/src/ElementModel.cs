@@ -27,19 +27,19 @@ internal sealed class ElementModel
 	}
 
 	/// <summary>The image's shapes.</summary>
-	public ShapeCollection k()
+	public ShapeCollection Shapes()
 	{
 		return this.composite.Shapes;
 	}
 
 	/// <summary>A new set of masks, one a shape, all shown in the shapes' own colours.</summary>
-	public MaskState h()
+	public MaskState CreateMaskState()
 	{
 		return new MaskState(this.composite.Shapes);
 	}
 
 	/// <summary>Whether the image's effects stay out of the paths its masks are queried by.</summary>
-	public bool d()
+	public bool SeparatesEffects()
 	{
 		return this.composite.SeparateEffects;
 	}
@@ -47,23 +47,23 @@ internal sealed class ElementModel
 	/// <summary>
 	/// The image's own hit areas; it has none apart from the outline of the element showing it.
 	/// </summary>
-	public PathHitTarget[] c()
+	public PathHitTarget[] HitTargets()
 	{
 		return new PathHitTarget[0];
 	}
 
 	/// <summary>An element showing this image for the target, coloured by the colourable.</summary>
-	public ElementBase SetOrigin(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color)
+	public ElementBase CreateElement(IHitTestTarget target, ChartFX.WinForms.Gauge.Primitives.IColorable color)
 	{
 		return new MaskedElement(target, color, this);
 	}
 
 	/// <summary>Fills each shown shape in its mask's colour.</summary>
-	public void a(ChartFX.WinForms.Internal.IGraphicsEx graphics, MaskState state)
+	public void Fill(ChartFX.WinForms.Internal.IGraphicsEx graphics, MaskState state)
 	{
 		foreach (Shape shape in this.composite.Shapes)
 		{
-			this.FillShape(graphics, state.a(shape));
+			this.FillShape(graphics, state.MaskOf(shape));
 		}
 	}
 
@@ -71,12 +71,12 @@ internal sealed class ElementModel
 	/// As the other overload, with the shadows limited to the clipper's path, which is in device
 	/// units.
 	/// </summary>
-	public void a(ChartFX.WinForms.Internal.IGraphicsEx graphics, MaskState state, Clipper clipper)
+	public void Fill(ChartFX.WinForms.Internal.IGraphicsEx graphics, MaskState state, Clipper clipper)
 	{
 		foreach (Shape shape in this.composite.Shapes)
 		{
-			Mask mask = state.a(shape);
-			if ((shape.f() & MaskTypes.Shadow) == 0)
+			Mask mask = state.MaskOf(shape);
+			if ((shape.MaskType() & MaskTypes.Shadow) == 0)
 			{
 				this.FillShape(graphics, mask);
 				continue;
@@ -84,8 +84,8 @@ internal sealed class ElementModel
 			Region clip = graphics.Clip;
 			Matrix transform = graphics.Transform;
 			graphics.Transform = new Matrix();
-			CombineMode mode = clipper.b() == ClipMode.Union ? CombineMode.Union : clipper.b() == ClipMode.Exclude ? CombineMode.Exclude : CombineMode.Intersect;
-			graphics.Graphics.SetClip(clipper.a(), mode);
+			CombineMode mode = clipper.Mode() == ClipMode.Union ? CombineMode.Union : clipper.Mode() == ClipMode.Exclude ? CombineMode.Exclude : CombineMode.Intersect;
+			graphics.Graphics.SetClip(clipper.Path(), mode);
 			graphics.Transform = transform;
 			this.FillShape(graphics, mask);
 			graphics.Clip = clip;
@@ -94,13 +94,13 @@ internal sealed class ElementModel
 
 	private void FillShape(ChartFX.WinForms.Internal.IGraphicsEx graphics, Mask mask)
 	{
-		if (mask == null || !mask.i() || mask.Color.A == 0)
+		if (mask == null || !mask.IsVisible() || mask.Color.A == 0)
 		{
 			return;
 		}
 		using (Brush brush = new SolidBrush(mask.Color))
 		{
-			graphics.FillPath(brush, mask.Shape.h());
+			graphics.FillPath(brush, mask.Shape.Path());
 		}
 	}
 }

@@ -21,7 +21,7 @@ internal sealed class LayoutContainer : ContainerNode
 
 	public LayoutContainer(IHitTestTarget target, IColorable color, MetaDataComposite composite, IRegion region)
 	{
-		this.target = target != null ? target : HitTargets.aiv;
+		this.target = target != null ? target : HitTargets.None;
 		this.color = color != null ? color : new SolidColor(Color.Empty);
 		this.composite = composite;
 		this.region = region;
@@ -29,7 +29,7 @@ internal sealed class LayoutContainer : ContainerNode
 	}
 
 	/// <summary>Whether the layers are drawn.</summary>
-	public void a(bool value)
+	public void ShowLayers(bool value)
 	{
 		this.showLayers = value;
 	}
@@ -41,10 +41,10 @@ internal sealed class LayoutContainer : ContainerNode
 		{
 			return;
 		}
-		MaskedElement layer = (MaskedElement)e.GetCanvas().GetCustomizableImage(this.composite).SetOrigin(this.target, this.color);
+		MaskedElement layer = (MaskedElement)e.GetCanvas().GetCustomizableImage(this.composite).CreateElement(this.target, this.color);
 		((IPathNode)layer).SetScaleLocation(this.region.Thickness / layer.ViewTransform().GetImageSize());
-		((IPathNode)layer).b(new PointF(this.region.Start, 0f));
-		layer.d(this.showLayers);
+		((IPathNode)layer).SetOffset(new PointF(this.region.Start, 0f));
+		layer.SetVisible(this.showLayers);
 		this.AddNode(layer);
 	}
 }

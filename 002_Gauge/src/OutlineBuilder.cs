@@ -6,14 +6,14 @@ using System.Drawing.Drawing2D;
 
 internal class OutlineBuilder
 {
-	private IRegion costente;
+	private IRegion region;
 
 	private MetaDataComposite composite;
 
 	public OutlineBuilder(MetaDataComposite visual, IRegion parameters)
 	{
 		this.composite = visual;
-		this.costente = parameters;
+		this.region = parameters;
 	}
 
 	/// <summary>
@@ -21,13 +21,13 @@ internal class OutlineBuilder
 	/// with the outline inset applied; other node kinds are skipped. Returns an empty path when no
 	/// MaskedElement is present.
 	/// </summary>
-	public GraphicsPath BuildClippedPath(float valorSpessore, DigitalUpdateEventArgs tipo)
+	public GraphicsPath BuildClippedPath(float thickness, DigitalUpdateEventArgs e)
 	{
-		LayoutContainer container = new LayoutContainer(null, null, this.composite, new OutlineBuilder.ScaledGeometry(valorSpessore, this.costente));
-		container.a(false);
-		((IPathNode)container).a(tipo);
+		LayoutContainer container = new LayoutContainer(null, null, this.composite, new OutlineBuilder.ScaledGeometry(thickness, this.region));
+		container.ShowLayers(false);
+		((IPathNode)container).Refresh(e);
 		GraphicsPath graphicsPath = new GraphicsPath();
-		foreach (IPathNode layer in container.d())
+		foreach (IPathNode layer in container.ChildNodes())
 		{
 			if (!(layer is MaskedElement))
 			{
@@ -44,9 +44,9 @@ internal class OutlineBuilder
 			GraphicsPath graphicsPath1 = null;
 			// In this clip mode the outline becomes a plain rectangle: the clip bounds intersected
 			// with the mask bounds. If they do not overlap the rectangle is empty.
-			if (vectorialLayer.GetClipper() != null && vectorialLayer.GetClipper().b() == ClipMode.Intersect)
+			if (vectorialLayer.GetClipper() != null && vectorialLayer.GetClipper().Mode() == ClipMode.Intersect)
 			{
-				RectangleF bounds = vectorialLayer.GetClipper().a().GetBounds();
+				RectangleF bounds = vectorialLayer.GetClipper().Path().GetBounds();
 				RectangleF rectangleF = masks[0].GetBounds();
 				bounds.Intersect(rectangleF);
 				graphicsPath1 = new GraphicsPath();
@@ -59,7 +59,7 @@ internal class OutlineBuilder
 			// Cloned so the transform below never alters the mask path the layer still owns.
 			GraphicsPath graphicsPath2 = (GraphicsPath)graphicsPath1.Clone();
 			System.Drawing.Drawing2D.Matrix matrix = new System.Drawing.Drawing2D.Matrix();
-			((IPathNode)vectorialLayer).a(matrix);
+			((IPathNode)vectorialLayer).ApplyPlacement(matrix);
 			graphicsPath2.Transform(matrix);
 			// Passing false keeps each layer's outline as its own figure instead of joining it to
 			// the previous one.

@@ -7,8 +7,8 @@ internal partial class ViewportPlacement
 
 	private readonly float scale;
 
-	public ViewportPlacement(ViewTransform containerSizeInfo, SizeF outerSize)
-		: this(containerSizeInfo, outerSize, 0f)
+	public ViewportPlacement(ViewTransform transform, SizeF outerSize)
+		: this(transform, outerSize, 0f)
 	{
 	}
 
@@ -26,7 +26,7 @@ internal partial class ViewportPlacement
 
 	public void ApplyTo(MaskedElement visualLayer)
 	{
-		((IPathNode)visualLayer).a(this.scale);
-		((IPathNode)visualLayer).b(this.offset);
+		((IPathNode)visualLayer).SetScale(this.scale);
+		((IPathNode)visualLayer).SetOffset(this.offset);
 	}
 }

@@ -3,25 +3,9 @@ using ChartFX.WinForms.Internal;
 
 namespace ChartFX.WinForms
 {
-	// Axis.8.cs reaches the axis's state under short names, and the painters call some of the axis's methods under
-	// other names: these point them at the fields and methods the other parts of Axis hold.
+	// The painters read the axis's pane through a property.
 	public abstract partial class Axis
 	{
-		private ref double li => ref dataMax;
-		private ref double lh => ref minValue;
-		private ref AxisStyles lg => ref styles;
-		private ref RepaintFlags lf => ref repaintFlags;
-		private ref Title ar => ref axisTitle;
-		private ref AxisPosition lc => ref axisPosition;
-		private ref ValueFormat ma => ref valueFormat;
-		private ref double ln => ref pixelsPerUnit;
-		private ref IScaleCalculator lq => ref cachedScaleData;
-
-		internal void GetScaleLimits(out double min, out double max, bool scaled) { GetScaledRange(out min, out max, scaled); }
-		internal void GetScaleRange(out double min, out double max, bool scaled) { GetScaledRange(out min, out max, scaled); }
-		internal void GetMinMax(out double min, out double max, bool scaled) { GetScaledRange(out min, out max, scaled); }
-		internal ValueFormat GetValueFormat() { return GetActiveFormat(); }
-		internal ValueFormat ak() { return GetActiveFormat(); }
 		internal Pane Pane { get { return GetPane(); } }
 
 		object IUIObject.GetValue(UIValue value)
@@ -37,15 +21,6 @@ namespace ChartFX.WinForms
 					return null;
 			}
 		}
-	}
-
-	// The painter and the panes ask the axes to paint, collect, rescale and hit-test under the short name.
-	public abstract partial class AxisCollection
-	{
-		internal void a(ScaleInfoBase scaleInfo, IGraphicsEx g, RepaintFlags repaint, ref Rectangle bounds) { PaintAxes(scaleInfo, g, repaint, ref bounds); }
-		internal AxisPaint a(MarkPainter painter, Rectangle[] bounds, AxisPaint paint) { return CollectPaint(painter, bounds, paint); }
-		internal void a(MarkPainter painter) { UpdateScale(painter); }
-		internal IUIObject a(MarkPainter painter, Rectangle[] bounds, int mouseX, int mouseY, bool byCharts) { return FindUIObject(painter, bounds, mouseX, mouseY, byCharts); }
 	}
 
 	/// <summary>The X axes of the chart; the first is the main X axis.</summary>

@@ -240,14 +240,14 @@ namespace ChartFX.WinForms
 					string sUpdate;
 					if (si.m_bUseXData)
 					{
-						string strX = axisX.ak().FormatNumber(pixelValue);
+						string strX = axisX.GetActiveFormat().FormatNumber(pixelValue);
 						// use correct number of digits for Y value
-						string strY = axisY.ak().FormatNumber(pixelVOrg - dY);
+						string strY = axisY.GetActiveFormat().FormatNumber(pixelVOrg - dY);
 						sUpdate = String.Format(culture, "{0},{1}", strX, strY);
 					}
 					else
-						sUpdate = axisY.ak().FormatNumber(pixelVOrg);
-					m_chart.DrawWindow.b(sUpdate);
+						sUpdate = axisY.GetActiveFormat().FormatNumber(pixelVOrg);
+					m_chart.DrawWindow.ShowDragValue(sUpdate);
 				}
 
 				if (si.m_bUseXData)
@@ -266,7 +266,7 @@ namespace ChartFX.WinForms
 			if (si.IsStyle(ChartStyles.ToolTips))
 			{
 				// restore former tooltip
-				m_chart.DrawWindow.m();
+				m_chart.DrawWindow.ClearDragValue();
 			}
 			m_chart.AllSeries.PointLabelOrganizer.ResumeAutoArrange();
 		}
@@ -387,7 +387,7 @@ namespace ChartFX.WinForms
 			}
 			if ( code == AttributeCode.Color )
 			{
-				if ( !m_chart.AllSeries.r() )
+				if ( !m_chart.AllSeries.ColorsEachPoint() )
 				{
 					m_chart.Series[m_s].Color = (Color)value;
 					return;
@@ -447,7 +447,7 @@ namespace ChartFX.WinForms
 			{
 				Pane pane = null;
 				ScaleInfoBase si = m_ambient.ScaleInfo;
-				if (((si.m_dwTypeProp & GalleryProp.OneSeries) != 0) || (si.m_seriesCount <= m_chart.AllSeries.k())
+				if (((si.m_dwTypeProp & GalleryProp.OneSeries) != 0) || (si.m_seriesCount <= m_chart.AllSeries.RequiredSeries)
 					|| (s < 0))
 				{
 					e.Mode = HighlightModes.Immediate;

@@ -176,8 +176,6 @@ namespace ChartFX.WinForms.Internal
     [System.Flags]
     public enum PaintBar : long
     {
-        // By number: the painter's Default 0x1, Background 0x80, Contents 0x10000, Frame 0x20000 (MarkPainter), and the
-        // Complete 0x2 and Client 0x8 every chart paint adds, which Chart.BeginPaintBar tests.
         Background = 0x80,
         BackgroundFilled = 0x200,
         Backscreen = 0x4,
@@ -280,8 +278,6 @@ namespace ChartFX.WinForms.Internal
     public enum AttributesFlags
     {
         None = 0,
-        // The values the painter clears by number (MarkPainter: Show3D, Horizontal, Cluster) and the
-        // global attributes write by number (GlobalAttributes.Serialize: the others but HideSeries).
         Cluster = 0x20000,
         EachBar = 0x10000,
         HideSeries = 0x4,
@@ -337,7 +333,7 @@ namespace ChartFX.WinForms.Internal
     [System.Flags]
     public enum ChartFlags
     {
-        // Of the bits 0xE0 only Persisted is used: the chart clears that group before it writes its flags (Chart.2.cs).
+        // Of the bits 0xE0 only Persisted is used: the chart clears that group before it writes its flags (Chart.Persistence.cs).
         b = 0x1,
         HasFont = 0x2,
         HasFullTrust = 0x4,
@@ -682,7 +678,7 @@ namespace ChartFX.WinForms.Internal
     [System.Flags]
     public enum PersFlags
     {
-        // Merge (keep what a load leaves unset) and Flags (one named entry per flag) are read by number as 1 and 2.
+        // Merge keeps what a load leaves unset; Flags writes one named entry per flag.
         None = 0,
         Copy = 0x1000,
         DoubleQuoteCfxAssemblyNames = 0x80000,
@@ -859,7 +855,6 @@ namespace ChartFX.WinForms.Internal
         AntiAlias = 0x1,
         HighQuality = 0x2,
         Text = 0x4,
-        // The painter smooths everything with (SmoothFlags)7.
         All = AntiAlias | HighQuality | Text,
         Fast = 0x8,
         Antialiasing = AntiAlias,
