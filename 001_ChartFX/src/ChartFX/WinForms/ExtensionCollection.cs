@@ -129,7 +129,7 @@ using System.Globalization;
       if (A_0) {
         // Only one gallery type can be the active one, so the loop stops after the first reset.
         foreach (object obj in this.MainList)
-          if (chart != null && ResetGalleryAttributes (obj, chart))
+          if (ResetGalleryAttributes (obj, chart))
             break;
 
         AttachToChart ((Chart) null);
@@ -412,7 +412,7 @@ using System.Globalization;
     /// </summary>
     private static bool ResetGalleryAttributes(object A_0, Chart A_1) {
       IGalleryTypeEx igt = A_0 as IGalleryTypeEx;
-      if (igt != null) {
+      if (igt != null && A_1 != null) {
         GlobalAttributes all = A_1.AllSeries;
         if (all.GalleryTypeEx == igt) {
           Gallery l = Gallery.Lines;
@@ -463,8 +463,7 @@ using System.Globalization;
     /// <include file='include/wf_global.xml' path='chartfx/method[@name="ExtensionCollection.Remove"]/*' />
     public void Remove(object obj) {
       RemoveFromTypeLists (obj);
-      if (chart != null)
-        ResetGalleryAttributes (obj, chart);
+      ResetGalleryAttributes (obj, chart);
 
       IExtensionX ext = obj as IExtensionX;
       if (ext != null) {
