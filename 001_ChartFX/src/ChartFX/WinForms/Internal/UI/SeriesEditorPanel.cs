@@ -116,7 +116,7 @@ namespace ChartFX.WinForms.Internal.UI
         /// <exclude />
         protected override void OnHandleDestroyed(EventArgs e)
         {
-            // The brush is created in InitInterface and released when the handle goes away.
+            // The brush is created when a list item is first drawn and released when the handle goes away.
             base.OnHandleDestroyed(e);
             if (fgBrush != null)
             {
@@ -126,9 +126,6 @@ namespace ChartFX.WinForms.Internal.UI
         }
         private void InitInterface()
         {
-            if (fgBrush == null)
-                fgBrush = new System.Drawing.SolidBrush(
-                    Color.FromArgb(64, SystemColors.Highlight.R, SystemColors.Highlight.G, SystemColors.Highlight.B));
             SuspendLayout();
             
             ResourceContext resources = new ResourceContext(rm, typeof(SeriesEditorPanel));
