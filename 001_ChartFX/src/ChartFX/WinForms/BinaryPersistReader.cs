@@ -591,8 +591,7 @@ namespace ChartFX.WinForms
 			}
 			else
 			{
-				// A type from another assembly is only made when it is persistable or a collection
-				if (type != null && type.Assembly != this._assem && !typeof(IPersistable).IsAssignableFrom(type) && (bflags != 2 || !typeof(System.Collections.IEnumerable).IsAssignableFrom(type)))
+				if (type != null && !ReflectionHelper.MayCreate(type, this._assem, bflags == 2))
 				{
 					type = null;
 				}

@@ -552,7 +552,7 @@ namespace ChartFX.WinForms
 				else
 				{
 					newType = ReflectionHelper.ResolveType( _assemblyEntry, type );
-					if(newType != null && typeFromFile && newType.Assembly != _assemblyThis && !typeof(IPersistable).IsAssignableFrom(newType) && ((fobj & ObjFlags.Collection)==0 || !typeof(IEnumerable).IsAssignableFrom(newType)))
+					if(newType != null && typeFromFile && !ReflectionHelper.MayCreate(newType, _assemblyThis, (fobj & ObjFlags.Collection)!=0))
 						newType = null;
 					if(newType == null)
 					{

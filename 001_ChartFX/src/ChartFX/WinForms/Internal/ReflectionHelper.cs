@@ -15,6 +15,15 @@ namespace ChartFX.WinForms.Internal
 		// readable when the library's version changes.
 		private const string LibraryPrefix = "ChartFX.";
 
+		/// <summary>
+		/// A type named in a stream is made only when it is the library's, persistable, or a
+		/// collection read as one.
+		/// </summary>
+		public static bool MayCreate(Type type, Assembly library, bool collection)
+		{
+			return type.Assembly == library || typeof(IPersistable).IsAssignableFrom(type) || (collection && typeof(IEnumerable).IsAssignableFrom(type));
+		}
+
 		public static string GetFormatedAssemblyName(Assembly assembly, bool version)
 		{
 			return version ? assembly.FullName : assembly.GetName().Name;
