@@ -8,6 +8,7 @@ Public Class clsNetworkUpgrade
     Private Fin_Version As String
 
     Public Function gf_AttachDatabase(ByVal ConnectionString As String, ByVal DatabaseName As String, ByVal FileList() As String) As Boolean
+        Dim Conn As SqlClient.SqlConnection = Nothing
         Try
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             ' Attaches a database to the current server
@@ -16,7 +17,6 @@ Public Class clsNetworkUpgrade
 
             Dim DatabaseExists As Boolean
 
-            Dim Conn As SqlClient.SqlConnection
             Dim cmd As SqlClient.SqlCommand
             'Check for the database
             Conn = New SqlClient.SqlConnection(ConnectionString)
@@ -53,6 +53,8 @@ Public Class clsNetworkUpgrade
 
         Catch ex As SqlClient.SqlException
             Throw New System.ApplicationException("Attach database failed: " & ex.Message)
+        Finally
+            If Conn IsNot Nothing Then Conn.Close()
         End Try
     End Function
 
@@ -181,7 +183,7 @@ Public Class clsNetworkUpgrade
             'Write extracted record dataset to xml file
             objDataSet.WriteXml(StrLicenseFile, XmlWriteMode.WriteSchema)
 
-            Call CreateNewServer(inForm)
+            If Not CreateNewServer(inForm) Then Return False
 
             Return True
 
@@ -373,7 +375,10 @@ Public Class clsNetworkUpgrade
             objDataSet.WriteXml(strFile, XmlWriteMode.WriteSchema)
 
         Catch ex As Exception
+            MsgBox(ex.Message)
             CreateNewServer = False
+        Finally
+            objFileStream.Close()
         End Try
 
     End Function
@@ -500,6 +505,8 @@ Public Class clsConnection
             gf_ExecuteSQL = False
             System.Windows.Forms.MessageBox.Show(ex.Message.ToString)
 
+        Finally
+            dbConn.Close()
         End Try
     End Function
 
@@ -549,7 +556,19 @@ Public Class clsConnection
                 End If
 
                 key = Microsoft.Win32.RegistryKey.OpenRemoteBaseKey(Microsoft.Win32.RegistryHive.LocalMachine, Environment.MachineName)
-                instanceKey = key.OpenSubKey("SOFTWARE\" & sFolder & "\Microsoft\Microsoft SQL Server\Instance Names\SQL")
+                instanceKey = key.OpenSubKey("SOFTWARE\Microsoft\Microsoft SQL Server\Instance Names\SQL")
+                If sFolder <> "" Then
+                    ' A 64-bit process lists the 32-bit instances of WOW6432Node as well.
+                    Dim wowKey As Microsoft.Win32.RegistryKey = key.OpenSubKey("SOFTWARE\" & sFolder & "\Microsoft\Microsoft SQL Server\Instance Names\SQL")
+                    If instanceKey Is Nothing Then
+                        instanceKey = wowKey
+                    ElseIf wowKey IsNot Nothing Then
+                        For Each instance In wowKey.GetValueNames()
+                            pTableInstance.Rows.Add(instance)
+                        Next
+                        wowKey.Close()
+                    End If
+                End If
 
                 'Build table record
                 If Not (instanceKey Is Nothing) Then
