@@ -144,7 +144,7 @@ Partial Class Rpt_Container
         '
         'SaveFileDialog
         '
-        Me.SaveFileDialog.CheckFileExists = True
+        Me.SaveFileDialog.CheckFileExists = False
         '
         'Rpt_Container
         '

@@ -189,8 +189,6 @@ Public Class Rpt_Container
 
                     SaveFileDialog.Filter = "Excel files (*.xls)|*.xls"
                     SaveFileDialog.FileName = Format(Now, "yyyyMMdd") & "_" & Format(Now, "HHmm") & "_" & rpt.Name
-                    ' The designer sets CheckFileExists to True, which would refuse a new file
-                    ' name. It is reset here before every export.
                     SaveFileDialog.CheckFileExists = False
 
                     Dim result As DialogResult = SaveFileDialog.ShowDialog
