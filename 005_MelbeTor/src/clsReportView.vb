@@ -258,7 +258,9 @@ Public Class clsReportView
         Catch ex As Exception
             MsgBox(ex.Message)
 
-            Thread.ResetAbort()
+            If (Thread.CurrentThread.ThreadState And System.Threading.ThreadState.AbortRequested) <> 0 Then
+                Thread.ResetAbort()
+            End If
             Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
         Finally
@@ -297,12 +299,12 @@ Public Class clsReportView
 
             Dim asmm As Assembly
             Dim AsmNamee As New AssemblyName
-            AsmNamee.CodeBase = Application.StartupPath & "\" & strAssemblyClass
+            AsmNamee.CodeBase = Application.StartupPath & "\" & strAssembly
 
             asmm = Assembly.Load(AsmNamee)
             Dim tt As Type
 
-            tt = asmm.GetType(strAssembly)
+            tt = asmm.GetType(strAssemblyClass)
 
             Dim objObject As Object
             objObject = Activator.CreateInstance(tt)
@@ -313,7 +315,7 @@ Public Class clsReportView
 
         Catch ex As Exception
             MsgBox(ex.ToString)
-            Return Nothing
+            Return New DataSet
         End Try
 
     End Function
@@ -535,6 +537,7 @@ Public Class clsReportView
             'NOTE: This SubClass is purposely for Special Report that 
             'uses the same param value throughout that tailor to their requirement
 
+            RemoveHandler RptViewer.Drillthrough, New Microsoft.Reporting.WinForms.DrillthroughEventHandler(AddressOf Me.DrillthroughEventHandler)
             AddHandler RptViewer.Drillthrough, New Microsoft.Reporting.WinForms.DrillthroughEventHandler(AddressOf Me.DrillthroughEventHandler)
 
             Dim rpParam(2) As ReportParameter
@@ -554,6 +557,7 @@ Public Class clsReportView
             dsReport = inDataset
             RptViewer.RefreshReport()
             RptViewer.ShowToolBar = True
+            Return True
 
         Catch ex As Exception
             MsgBox(ex.ToString)
@@ -616,6 +620,7 @@ Public Class clsReportView
         stream = New System.IO.FileStream(strPath, IO.FileMode.Create)
         Try
             stream.Write(renderBytes, 0, renderBytes.Length)
+            Return True
         Catch ex As Exception
             Return False
         Finally
@@ -682,6 +687,7 @@ Public Class clsReportView
         stream = New System.IO.FileStream(strPath, IO.FileMode.Create)
         Try
             stream.Write(renderBytes, 0, renderBytes.Length)
+            Return True
         Catch ex As Exception
             Return False
         Finally
@@ -749,6 +755,7 @@ Public Class clsReportView
         stream = New System.IO.FileStream(strPath, IO.FileMode.Create)
         Try
             stream.Write(renderBytes, 0, renderBytes.Length)
+            Return True
         Catch ex As Exception
             Return False
         Finally
