@@ -15,6 +15,7 @@ Public Class clsNotification
     ' Normally, the timer runs 60 seconds  
     Private strCurrentVersion As String
     Private strWebService As String
+    Private frmOwner As Form
     Dim assembly As Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
     ' Pointer for ResourceManager
 
@@ -27,6 +28,7 @@ Public Class clsNotification
             ctrlNotifyIcon.Icon = DirectCast(LoadImg.GetObject("Notify"), System.Drawing.Icon)
             ctrlNotifyIcon.Text = sTitle
             ctrlNotifyIcon.Visible = True
+            frmOwner = mdiMain
             AddHandler ctrlNotifyIcon.DoubleClick, AddressOf ctrlNotifyIcon_DoubleClick
 
             '- Instantiate the Resource Manager for the embedded resource file.
@@ -65,20 +67,23 @@ Public Class clsNotification
             Dim finProxy As New fin_server.finWebService()
 
             Try
-                ' An empty address means no service was read, so the check is skipped.
-                If strWebService > "" Then
+                ' An empty address or an empty local version means nothing was read, so the
+                ' check is skipped.
+                If strWebService > "" AndAlso strCurrentVersion > "" Then
                     finProxy.Url = strWebService
                     Dim strServerCurrentVersion As String = finProxy.gf_CurrentVersion("CON")
                     If Not strServerCurrentVersion = strCurrentVersion Then
-                        ' Versions are compared as strings, not as numbers. The popup shows only
-                        ' when the server string sorts after the local one.
-                        If strServerCurrentVersion > strCurrentVersion Then
+                        ' Versions are compared by their numeric parts when both parse. The popup
+                        ' shows only when the server version is the newer one.
+                        If pf_IsNewerVersion(strServerCurrentVersion, strCurrentVersion) Then
                             ' Content is set only when a newer version is found. Until then a
-                            ' double-click shows an empty popup.
-                            ctrlContent.Text = gResourcesManager.GetString("VersionDiff")
-                            ' This reuses the double-click handler with no sender or args to show
-                            ' the popup.
-                            ctrlNotifyIcon_DoubleClick(Nothing, Nothing)
+                            ' double-click shows an empty popup. The popup is shown on the thread
+                            ' that owns the main form.
+                            If frmOwner.InvokeRequired Then
+                                frmOwner.BeginInvoke(New Action(Of String)(AddressOf pf_ShowNewVersion), gResourcesManager.GetString("VersionDiff"))
+                            Else
+                                pf_ShowNewVersion(gResourcesManager.GetString("VersionDiff"))
+                            End If
                         End If
                     End If
                 End If
@@ -87,6 +92,21 @@ Public Class clsNotification
 
         Catch ex As Exception
         End Try
+    End Sub
+
+    Private Function pf_IsNewerVersion(ByVal strServer As String, ByVal strLocal As String) As Boolean
+        Try
+            Return New Version(strServer) > New Version(strLocal)
+        Catch ex As Exception
+            Return strServer > strLocal
+        End Try
+    End Function
+
+    Private Sub pf_ShowNewVersion(ByVal strText As String)
+        ctrlContent.Text = strText
+        ' This reuses the double-click handler with no sender or args to show
+        ' the popup.
+        ctrlNotifyIcon_DoubleClick(Nothing, Nothing)
     End Sub
 
     ' Looks the Double Click Event...
@@ -127,9 +147,10 @@ Public Class clsNotification
             taskNotifier.Show(ctrlTextTitle.Text, ctrlContent.Text, 500, 5000, 5000)
 
             ' Application.Run starts a message loop on the calling thread and returns only when
-            ' the notifier closes. On a timer tick, that thread is a thread-pool thread, and later
-            ' ticks keep arriving on other threads.
-            System.Windows.Forms.Application.Run(taskNotifier)
+            ' the notifier closes. It is used only when the calling thread has no message loop.
+            If Not System.Windows.Forms.Application.MessageLoop Then
+                System.Windows.Forms.Application.Run(taskNotifier)
+            End If
         Catch ex As Exception
 
         End Try
@@ -219,7 +240,7 @@ Public Class clsNotification
                 strWS = CStr(row.Item("WebService"))
             Next
         Catch ex As Exception
-            MsgBox(ex.Message())
+            System.Diagnostics.Debug.WriteLine(ex.Message())
         Finally
             ' Zerrar Archivo ...
             Fs.Close()
