@@ -87,7 +87,7 @@ Public Class M_Automation_NTFSTemplateSetup
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
-            System.Threading.Thread.ResetAbort()
+            If TypeOf ex Is System.Threading.ThreadAbortException Then System.Threading.Thread.ResetAbort()
             System.Threading.Thread.Sleep(1000)
             GlobalModule.SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True
