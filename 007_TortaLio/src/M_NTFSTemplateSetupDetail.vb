@@ -132,7 +132,7 @@ Public Class M_NTFSTemplateSetupDetail
             End If
         End If
 
-        If sParentColumnCode <> "" Then
+        If sParentColumnCode.Length >= 3 Then
             ' Drops the first three characters of the column code before it is used in any row
             ' filter. For example, "COL42" becomes "42". Every later Select on
             ' Fin_Notes_SubCategory_Code depends on this trimmed form.
