@@ -206,9 +206,10 @@ Public Class M_NTFS_ConversionSubTranx
             Else
                 pblnSave = .gf_Validate(ErrorProvider, cboNTFSConversion, cboSubCategory, txtSubCategoryCode, txtDescription, sFinSubCategoryCode)
                 If pblnSave = True Then
-                    .gf_SaveRecord(sFinSubCategoryCode, cboNTFSConversion, cboSubCategory, txtSubCategoryCode, txtDescription, Me.Name)
-                    mblnDirty = clsData.Modified.No
-                    Me.Close()
+                    If .gf_SaveRecord(sFinSubCategoryCode, cboNTFSConversion, cboSubCategory, txtSubCategoryCode, txtDescription, Me.Name) Then
+                        mblnDirty = clsData.Modified.No
+                        Me.Close()
+                    End If
                 End If
             End If
 
@@ -249,10 +250,12 @@ Public Class M_NTFS_ConversionSubTranx
 
         ' Set to 1 so tabpDetails_Leave skips its own prompt while this close path runs.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim pResult As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If pResult = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf pResult = DialogResult.No Then
+            mblnDirty = clsData.Modified.No
         End If
-        mblnDirty = clsData.Modified.No
         iClickTime = 0
     End Sub
 #End Region
@@ -323,6 +326,7 @@ Public Class M_NTFS_ConversionSubTranx
     ''' moves only after the record has loaded.
     ''' </summary>
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinSubCategoryCode
         Try
             If iCurRow > 0 Then
                 sFinSubCategoryCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_Notes_ConversionSubCat_Code").Value
@@ -331,6 +335,7 @@ Public Class M_NTFS_ConversionSubTranx
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            sFinSubCategoryCode = sPrevCode
             Exit Sub
         End Try
     End Sub
@@ -338,6 +343,7 @@ Public Class M_NTFS_ConversionSubTranx
     ''' Stops at the last row; on error behaves like NavigateUp.
     ''' </summary>
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinSubCategoryCode
         Try
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinSubCategoryCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_Notes_ConversionSubCat_Code").Value
@@ -346,6 +352,7 @@ Public Class M_NTFS_ConversionSubTranx
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            sFinSubCategoryCode = sPrevCode
             Exit Sub
         End Try
     End Sub
@@ -401,7 +408,7 @@ Public Class M_NTFS_ConversionSubTranx
                 ' last filter set stays on the view.
                 For liIdx As Integer = 1 To dtTable.Columns.Count - 2
                     If dtTable.Columns(liIdx).DataType.Equals(GetType(String)) Then
-                        dtTable.DefaultView.RowFilter = "" & dtTable.Columns(liIdx).ColumnName & " Like '%" & lFilter.Replace("'", "''") & "%'"
+                        dtTable.DefaultView.RowFilter = "" & dtTable.Columns(liIdx).ColumnName & " Like '%" & pf_EscapeLikeValue(lFilter) & "%'"
                     End If
                     If dtTable.Columns(liIdx).MaxLength > 0 Then
                         If dtTable.DefaultView.Count > 0 Then
@@ -424,6 +431,21 @@ Public Class M_NTFS_ConversionSubTranx
 
     End Sub
 
+    Private Function pf_EscapeLikeValue(ByVal sValue As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each c As Char In sValue
+            Select Case c
+                Case "*"c, "%"c, "["c, "]"c
+                    sb.Append("[").Append(c).Append("]")
+                Case "'"c
+                    sb.Append("''")
+                Case Else
+                    sb.Append(c)
+            End Select
+        Next
+        Return sb.ToString()
+    End Function
+
 #End Region
 
 #Region "Tabpage Details Leave"
@@ -444,7 +466,7 @@ Public Class M_NTFS_ConversionSubTranx
                         pf_ClearForm()
                         .gf_IntializeForm(dgvSummary, cboNTFSConversion, cboMainCategory)
                         iDeleteDirty = 0
-                        mblnDirty = clsData.Modified.Yes
+                        mblnDirty = clsData.Modified.No
                     End With
 
                 End If
