@@ -122,10 +122,11 @@ Public Class M_NTFS_MainCategory
                 If .gf_Validate(Me.ErrorProvider, Me.txtMainCategoryCode, Me.txtDescription, _
                                 Me.chkEdit, Me.txtAlternateText, Me.cboType, _
                                 sFinMainCategoryCode) = True Then
-                    .gf_SaveRecord(sFinMainCategoryCode, Me.txtMainCategoryCode, Me.txtDescription, _
-                                   Me.chkEdit, Me.txtAlternateText, Me.cboType, Me.chkHideRptColumn, Me.Name)
-                    mblnDirty = False
-                    Me.Close()
+                    If .gf_SaveRecord(sFinMainCategoryCode, Me.txtMainCategoryCode, Me.txtDescription, _
+                                   Me.chkEdit, Me.txtAlternateText, Me.cboType, Me.chkHideRptColumn, Me.Name) Then
+                        mblnDirty = False
+                        Me.Close()
+                    End If
                 End If
             End If
         End With
@@ -157,11 +158,13 @@ Public Class M_NTFS_MainCategory
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         iClickTime = 1
 
-        ' Answering Yes saves and closes. Any other answer leaves the dirty flag cleared.
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        ' Answering Yes saves and closes. No clears the dirty flag; Cancel keeps it.
+        Dim lResult As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If lResult = Windows.Forms.DialogResult.Yes Then
             Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf lResult = Windows.Forms.DialogResult.No Then
+            mblnDirty = False
         End If
-        mblnDirty = False
 
         iClickTime = 0
     End Sub
@@ -355,8 +358,8 @@ Public Class M_NTFS_MainCategory
             pf_ClearForm()
 
             pclsMNotesMainCategory.gf_IntializeForm(Me.dgvSummary, Me.cboType)
+            mblnDirty = False
         End If
-        mblnDirty = clsData.Modified.True
     End Sub
     Private Sub chkEdit_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkEdit.CheckedChanged
         mblnDirty = clsData.Modified.True
