@@ -83,11 +83,12 @@ Public Class M_NTFS_Section
         With pclsMNotesSection
             If .gf_ValidateUserSecurities(True) Then
                 If .gf_Validate(ErrorProvider, Me.txtMainCategoryCode, Me.txtDescription, sFinNotesSectionCode) Then
-                    .gf_SaveRecord(sFinNotesSectionCode, Me.txtMainCategoryCode, Me.txtDescription, Me.Name)
+                    If .gf_SaveRecord(sFinNotesSectionCode, Me.txtMainCategoryCode, Me.txtDescription, Me.Name) Then
 
-                    mblnDirty = Modified.No
-                    ' Cleared before closing, because the record has just been saved.
-                    Me.Close()
+                        mblnDirty = Modified.No
+                        ' Cleared before closing, because the record has just been saved.
+                        Me.Close()
+                    End If
                 End If
             End If
         End With
@@ -114,10 +115,12 @@ Public Class M_NTFS_Section
 
         ' Answering Yes saves through the Save and Close path, which also closes the form when
         ' validation passes.
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then 'Then save
+        Dim lResult As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If lResult = Windows.Forms.DialogResult.Yes Then 'Then save
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf lResult = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click
@@ -163,19 +166,23 @@ Public Class M_NTFS_Section
 
 
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinNotesSectionCode
         Try
             If iCurRow > 0 Then
                 sFinNotesSectionCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_Notes_Section_Code").Value
                 Call RetrieveFormData()
                 mblnDirty = Modified.No
-                ' The index changes only after the record loads. If loading throws, the exception
-                ' is swallowed and iCurRow stays put.
+                ' The index changes only after the record loads. If loading throws, the error
+                ' is shown, the previous code is kept and iCurRow stays put.
                 iCurRow = (iCurRow - 1)
             End If
         Catch ex As Exception
+            sFinNotesSectionCode = sPrevCode
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinNotesSectionCode
 
         Try
             ' Moves only while a next row exists, e.g. with 5 rows iCurRow must be below 4.
@@ -186,6 +193,8 @@ Public Class M_NTFS_Section
                 iCurRow = (iCurRow + 1)
             End If
         Catch ex As Exception
+            sFinNotesSectionCode = sPrevCode
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -288,10 +297,9 @@ Public Class M_NTFS_Section
                 .gf_ClearForm(Me)
                 .gf_IntializeForm(dgvSummary)
             End With
-
+            mblnDirty = Modified.No
 
         End If
-        mblnDirty = Modified.Yes
 
     End Sub
 #End Region
