@@ -204,9 +204,11 @@ Public Class M_NTFS_SubCategory
                 If .gf_Validate(ErrorProvider, txtSubCategoryCode, txtDescription, chkEdit, txtAlternateText, cboMainCategory, sFinSubCategoryCode) = True Then
 
                     '---Insert/Update record
-                    .gf_SaveRecord(sFinSubCategoryCode, txtSubCategoryCode, txtDescription, chkEdit, txtAlternateText, cboMainCategory, chkHideRptColumn, Me.Name)
-                    mblnDirty = FMergeBusiness.clsData.Modified.None
-                    Me.Close()
+                    bResult = .gf_SaveRecord(sFinSubCategoryCode, txtSubCategoryCode, txtDescription, chkEdit, txtAlternateText, cboMainCategory, chkHideRptColumn, Me.Name)
+                    If bResult = True Then
+                        mblnDirty = FMergeBusiness.clsData.Modified.None
+                        Me.Close()
+                    End If
                 End If
             End If
         End With
@@ -252,11 +254,13 @@ Public Class M_NTFS_SubCategory
         '---This is to indicate the current click came from 
         '   toolbar close instead of form close
         iClickTime = 1
-        If FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty) = System.Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As DialogResult = FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = System.Windows.Forms.DialogResult.Yes Then
             ' Yes saves and closes through the Save and Close path, including its validation.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = System.Windows.Forms.DialogResult.No Then
+            mblnDirty = FMergeBusiness.clsData.Modified.None
         End If
-        mblnDirty = FMergeBusiness.clsData.Modified.None
         iClickTime = 0
     End Sub
 
@@ -315,6 +319,7 @@ Public Class M_NTFS_SubCategory
     Private Sub NavigateUp()
         '---This function determine the current row, populate the information
         'about the above record
+        Dim sPrevCode As String = sFinSubCategoryCode
         Try
             ' Stops at the first row. Row -1 is never read.
             If iCurRow > 0 Then
@@ -326,12 +331,15 @@ Public Class M_NTFS_SubCategory
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            sFinSubCategoryCode = sPrevCode
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
     Private Sub NavigateDown()
         '---This function determine the current row, populate the information
         'about the below record
+        Dim sPrevCode As String = sFinSubCategoryCode
         Try
             ' Stops at the last row. Rows.Count - 1 is the highest valid index.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
@@ -341,7 +349,8 @@ Public Class M_NTFS_SubCategory
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            sFinSubCategoryCode = sPrevCode
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -431,7 +440,7 @@ Public Class M_NTFS_SubCategory
                 If dtTable.Columns(i).DataType.Equals(GetType(String)) Then
                     ' Apostrophes are doubled so the text stays inside the quoted RowFilter
                     ' literal. For example, it's becomes it''s.
-                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & lFilter.Replace("'", "''") & "%'"
+                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & pf_EscapeLike(lFilter) & "%'"
                 End If
 
                 ' DataColumn.MaxLength is -1 unless a length was set, so only columns with a
@@ -477,7 +486,7 @@ Public Class M_NTFS_SubCategory
                         pf_ClearForm()
                         .gf_IntializeForm(Me.dgvSummary, Me.cboMainCategory)
                         iDeleteDirty = 0
-                        mblnDirty = FMergeBusiness.clsData.Modified.Yes
+                        mblnDirty = FMergeBusiness.clsData.Modified.None
                     End If
                 End If
             End If
@@ -499,6 +508,21 @@ Public Class M_NTFS_SubCategory
         End If
 
     End Sub
+
+    Private Function pf_EscapeLike(ByVal sText As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each c As Char In sText
+            Select Case c
+                Case "["c, "]"c, "*"c, "%"c
+                    sb.Append("[").Append(c).Append("]")
+                Case "'"c
+                    sb.Append("''")
+                Case Else
+                    sb.Append(c)
+            End Select
+        Next
+        Return sb.ToString()
+    End Function
 #End Region
 
 End Class
