@@ -109,6 +109,7 @@ Public Class M_NTFS_SubGrExport_Nature
     Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
         'ClearForm
         pclsMNTFSSubGrExportNature.gf_ClearForm(Me)
+        sFinCode = ""
 
         'InitilaizeForm
         bIsLoadForm = True
@@ -334,10 +335,12 @@ Public Class M_NTFS_SubGrExport_Nature
         ' twice.
         iClickTime = 1
 
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim lResult As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If lResult = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf lResult = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.No
 
         iClickTime = 0
     End Sub
@@ -412,6 +415,9 @@ Public Class M_NTFS_SubGrExport_Nature
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            bRetrieveRecords = False
+            bIsLoadForm = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -428,6 +434,9 @@ Public Class M_NTFS_SubGrExport_Nature
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            bRetrieveRecords = False
+            bIsLoadForm = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 
