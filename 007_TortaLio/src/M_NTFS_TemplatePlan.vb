@@ -81,8 +81,8 @@ Partial Public Class M_NTFS_TemplatePlan
                     .tlbBsForm_ToolBarbtnSaveNNew_Click()
                 Else
                     .ClearForm()
+                    .mblnDirty = Modified.clear
                 End If
-                .mblnDirty = Modified.clear
             End If
         End With
     End Sub
@@ -91,6 +91,11 @@ Partial Public Class M_NTFS_TemplatePlan
         With Me
             ' Going back to the summary tab discards the detail form and reloads the summary list.
             If .tabInfomation.SelectedIndex = 0 Then
+                If .mblnDirty = Modified.intDirty Then
+                    .tabInfomation.SelectTab("tabpDetails")
+                    txtTemplatePlanCode.Focus()
+                    Exit Sub
+                End If
                 .ClearForm()
                 .pclsMNTFSTemplatePlan.gf_IntializeForm(.dgvSummary)
                 .mblnDirty = Modified.clear
@@ -154,10 +159,12 @@ Partial Public Class M_NTFS_TemplatePlan
         ' Raised while the close prompt runs so that tabpDetails_Leave, fired as the form closes,
         ' does not ask the user a second time. It is reset to 0 afterwards whatever the answer.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim lResult As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If lResult = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf lResult = DialogResult.No Then
+            mblnDirty = Modified.clear
         End If
-        mblnDirty = Modified.clear
         iClickTime = 0
     End Sub
 
@@ -244,6 +251,7 @@ Partial Public Class M_NTFS_TemplatePlan
             .gf_IntializeForm(dgvSelectTemplate, sFinCode, chkShowAll, "Initialize")
             ChkAll.Visible = False
         End With
+        iDeleteDirty = 0
         ErrorProvider.Clear()
     End Sub
 
