@@ -97,12 +97,13 @@ Public Class M_NotesExcludeTemplate
     Handles chkShowAll.CheckedChanged
         Try
             With pclsM_NotesExcludeTemplate
-                ' Any exception from the reload is discarded, so the grid keeps its earlier
-                ' contents and no message is shown.
+                ' If the reload throws, the grid keeps its earlier contents and the error is
+                ' shown to the user.
                 .gf_IntializeForm(Me.dgvExcludeTemplate, Me.chkShowAll)
             End With
         Catch ex As Exception
-
+            System.Windows.Forms.MessageBox.Show(ex.Message, Me.Text, _
+                System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         End Try
 
     End Sub
