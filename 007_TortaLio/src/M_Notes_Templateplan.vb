@@ -29,7 +29,7 @@ Public Class M_Notes_TemplatePlan
             ChkAll.Visible = False
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -87,10 +87,10 @@ Public Class M_Notes_TemplatePlan
                         tlbBsForm_ToolBarbtnSaveNNew_Click()
                     Else
                         ClearForm()
+                        mblnDirty = clsData.Modified.blnFalse
                     End If
-                    ' The dirty flag is cleared whatever the answer, even when the save fails
-                    ' validation.
-                    mblnDirty = clsData.Modified.blnFalse
+                    ' The dirty flag is cleared by a successful save or when the edits are
+                    ' dropped; a save that fails validation keeps it set.
                 End If
 
         End Select
@@ -99,6 +99,12 @@ Public Class M_Notes_TemplatePlan
 
     Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tabInfomation.Click
         If tabInfomation.SelectedIndex = 0 Then
+            ' Edits that the leave prompt could not save keep the details tab.
+            If mblnDirty = clsData.Modified.blnTrue Then
+                tabInfomation.SelectTab("tabpDetails")
+                txtTemplatePlanCode.Focus()
+                Exit Sub
+            End If
             ClearForm()
 
             pclsMNotesTemplatePlan.gf_IntializeForm(dgvSummary)
@@ -164,9 +170,10 @@ Public Class M_Notes_TemplatePlan
         Select Case clsData.gf_CloseForm(Me, mblnDirty)
             Case Windows.Forms.DialogResult.Yes
                 tlbBsForm_ToolBarbtnSaveNClose_Click()
+            Case Windows.Forms.DialogResult.No
+                ' Cleared when the edits are discarded, since the form is being closed.
+                mblnDirty = clsData.Modified.blnFalse
         End Select
-        ' Cleared whatever the answer, since the form is being closed.
-        mblnDirty = clsData.Modified.blnFalse
         iClickTime = 0
     End Sub
 
@@ -224,7 +231,7 @@ Public Class M_Notes_TemplatePlan
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -240,7 +247,7 @@ Public Class M_Notes_TemplatePlan
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -254,6 +261,8 @@ Public Class M_Notes_TemplatePlan
         End With
 
         ChkAll.Visible = False
+
+        DeleteDirty = 0
 
         objError.Clear()
     End Sub
