@@ -289,7 +289,7 @@ Retrieve:
                 End If
             End With
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub tlbBsForm_SaveNNew_Click() Handles tlbBsForm.ToolBarbtnSaveNNew_Click
@@ -313,6 +313,7 @@ Retrieve:
                 End If
             End With
         Catch ex As Exception
+            MsgBox(ex.Message)
         Finally
         End Try
     End Sub
@@ -350,7 +351,7 @@ Retrieve:
                 End If
             End With
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()
@@ -446,7 +447,7 @@ Retrieve:
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
-            System.Threading.Thread.ResetAbort()
+            If TypeOf ex Is System.Threading.ThreadAbortException Then System.Threading.Thread.ResetAbort()
             System.Threading.Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True
