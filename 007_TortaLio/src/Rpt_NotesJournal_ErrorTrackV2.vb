@@ -218,10 +218,12 @@ Public Class Rpt_NotesJournal_ErrorTrackV2
                     oThread.IsBackground = True
                     oThread.Start()
 
-                    Call .gf_ProcessReport(Me.Name, Me.ErrorProvider, New RPT.Rpt_Container, Me.cboPeriod, Me.cboGroup, Me.cboEntity, Me.chkAllEntity, Me.chkAllGroupNEntity, Me.rdYearToPeriod, Me.rdYearToQuarter, Me.rdYearToDate)
-
-                    ' Stops the indicator started above once the report returns.
-                    SplashFrom.LoadingCircle1.Active = False
+                    Try
+                        Call .gf_ProcessReport(Me.Name, Me.ErrorProvider, New RPT.Rpt_Container, Me.cboPeriod, Me.cboGroup, Me.cboEntity, Me.chkAllEntity, Me.chkAllGroupNEntity, Me.rdYearToPeriod, Me.rdYearToQuarter, Me.rdYearToDate)
+                    Finally
+                        ' Stops the indicator started above once the report returns.
+                        SplashFrom.LoadingCircle1.Active = False
+                    End Try
                 End If
             End With
 
@@ -229,8 +231,9 @@ Public Class Rpt_NotesJournal_ErrorTrackV2
             Application.DoEvents()
 
         Catch ex As Exception
-            ' Any exception only restores the cursor and is not shown to the user.
+            ' Any exception restores the cursor and is shown to the user.
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
