@@ -38,6 +38,8 @@ Public Class Rpt_NotesListingV2
                 Me.Close()
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Me.Close()
         End Try
     End Sub
 
@@ -134,10 +136,12 @@ Public Class Rpt_NotesListingV2
                     lathread.IsBackground = True
                     lathread.Start()
 
-                    .gf_ProcessReport(fMdiForm, New MelbeTor.Rpt_Container, cboFromPeriod, cboToPeriod, cboGroup, cboEntity, Nothing)
-
-                    ' This stops the indicator, and only after the report call returns.
-                    SplashFrom.LoadingCircle1.Active = False
+                    Try
+                        .gf_ProcessReport(fMdiForm, New MelbeTor.Rpt_Container, cboFromPeriod, cboToPeriod, cboGroup, cboEntity, Nothing)
+                    Finally
+                        ' This stops the indicator once the report call has finished or failed.
+                        SplashFrom.LoadingCircle1.Active = False
+                    End Try
                 End If
             End With
 
@@ -148,6 +152,7 @@ Public Class Rpt_NotesListingV2
 
         Catch ex As Exception
             fMdiForm.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End Try
     End Sub
