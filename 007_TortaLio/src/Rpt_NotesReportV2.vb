@@ -338,7 +338,7 @@ Public Class Rpt_NotesReportV2
       Application.DoEvents()
     Catch ex As Exception
       fMdiForm.Cursor = Cursors.Default
-      'No Need to Handle the Error
+      MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Try
 
 
