@@ -160,7 +160,9 @@ Public Class Rpt_Notes_CellET
             Me.Cursor = Cursors.Default
             Application.DoEvents()
         Catch ex As Exception
+            SplashFrom.LoadingCircle1.Active = False
             Me.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
