@@ -53,8 +53,12 @@ Public Class Trx_NTFSV2_GrpJR_SaveRecurring
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' A Yes answer goes through the same save path as Save and Close, including the permission
         ' and input checks.
-        If gf_CloseForm(Me, mblnDirty) = System.Windows.Forms.DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = Modified.UnModified
+        Dim lResult As System.Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If lResult = System.Windows.Forms.DialogResult.Yes Then
+            tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf lResult = System.Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.UnModified
+        End If
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
