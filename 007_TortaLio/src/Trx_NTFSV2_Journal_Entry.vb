@@ -536,11 +536,13 @@ Public Class Trx_NTFSV2_Journal_Entry
         ' iClickTime = 1 makes tabpDetails_Leave skip its own save prompt while the close prompt
         ' is in charge.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgResult As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgResult = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgResult = DialogResult.No Then
+            mblnDirty = Modified.False
         End If
 
-        mblnDirty = Modified.False
         iClickTime = 0
 
     End Sub
@@ -676,11 +678,12 @@ Public Class Trx_NTFSV2_Journal_Entry
             End If
 
             dtTable = dgvSummary.dgvData.DataSource
+            Dim sRowFilter As String = dtTable.DefaultView.RowFilter
 
             ' Columns 1 to Count-2 are tried in turn, so the first and last columns are never
             ' filtered on. Each pass overwrites RowFilter, so only one column's filter is active
             ' at a time. The loop stops at the first column with MaxLength > 0 whose filter leaves
-            ' at least one row.
+            ' at least one row; if none does, the filter set by gf_IntializeForm is put back.
             For iLoop = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns(iLoop).DataType.Equals(GetType(System.String)) Then
                     ' Quotes are doubled so the text stays one RowFilter literal. For example, a
@@ -696,6 +699,9 @@ Public Class Trx_NTFSV2_Journal_Entry
                     End If
                 End If
             Next
+            If iLoop > dtTable.Columns.Count - 2 Then
+                dtTable.DefaultView.RowFilter = sRowFilter
+            End If
         Else
             cboGroup.Focus()
             mblnDirty = Modified.False
