@@ -126,7 +126,7 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
                     End With
 
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
                 Finally
                     Me.Cursor = Cursors.Default
 
@@ -291,6 +291,7 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
                 End If
             End With
         Catch ex As Exception
+            MsgBox(ex.Message)
 
         Finally
 
@@ -323,7 +324,7 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
             End With
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         Finally
 
         End Try
