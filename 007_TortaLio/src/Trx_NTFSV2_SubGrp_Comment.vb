@@ -323,11 +323,13 @@ Public Class Trx_NTFSV2_SubGrp_Comment
     End Sub
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         iClickTime = 1
-        ' A Yes answer saves and closes. mblnDirty is reset whatever the answer.
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        ' A Yes answer saves and closes. A No answer resets mblnDirty; a cancel keeps it.
+        Dim dlgAnswer As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgAnswer = Windows.Forms.DialogResult.Yes Then
             Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgAnswer = Windows.Forms.DialogResult.No Then
+            mblnDirty = clsData.Modified.UnSaved
         End If
-        mblnDirty = clsData.Modified.UnSaved
         iClickTime = 0
     End Sub
 
@@ -442,11 +444,13 @@ Public Class Trx_NTFSV2_SubGrp_Comment
             End If
 
             dtTable = DirectCast(dgvSummary.dgvData.DataSource, DataTable)
+            Dim sRowFilter As String = dtTable.DefaultView.RowFilter
             ' The first and last columns are skipped. Each string column replaces RowFilter rather
             ' than combining with it. The loop stops at the first column with MaxLength above 0
-            ' whose filter leaves rows. If none does, the filter from the last string column
-            ' checked stays applied.
-            For i As Integer = 1 To dtTable.Columns.Count - 2
+            ' whose filter leaves rows. If none does, the filter set by gf_IntializeForm is put
+            ' back.
+            Dim i As Integer
+            For i = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns(i).DataType.Equals(GetType(System.String)) Then
                     ' Single quotes are doubled so the filter text stays a valid RowFilter string
                     ' literal.
@@ -459,6 +463,9 @@ Public Class Trx_NTFSV2_SubGrp_Comment
                     End If
                 End If
             Next
+            If i > dtTable.Columns.Count - 2 Then
+                dtTable.DefaultView.RowFilter = sRowFilter
+            End If
 
         Else
             cboGroup.Focus()
