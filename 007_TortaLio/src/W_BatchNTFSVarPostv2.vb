@@ -96,7 +96,7 @@ Public Class W_BatchNTFSVarPostv2
                 End If
             End With
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()
@@ -160,7 +160,9 @@ Public Class W_BatchNTFSVarPostv2
                                     ' code is reversed before new data is generated.
                                     ' sTransModifiedBy and sBatchTranxCode are passed on to the
                                     ' posting form and to the delete below.
-                                    pclsBatchNTFSVarPostV2.gf_ReversePreviousJournal(Me.cboEntity, Me.cboPeriod, Me.txtAggregate.Text, sTransModifiedBy, True, sBatchTranxCode)
+                                    ' A failed lookup of the previous journal skips posting for this row,
+                                    ' so no second journal is posted beside the one it should replace.
+                                    If pclsBatchNTFSVarPostV2.gf_ReversePreviousJournal(Me.cboEntity, Me.cboPeriod, Me.txtAggregate.Text, sTransModifiedBy, True, sBatchTranxCode) = False Then bGenerateData = False
 
                                     Me.BringToFront()
                                     .Rows(intCount).Cells("Status").Value = "Processing..."
@@ -242,6 +244,7 @@ Public Class W_BatchNTFSVarPostv2
                                                             System.Windows.Forms.Application.DoEvents()
                                                             Me.BringToFront()
                                                         End If
+                                                        frm.Dispose()
                                                         Me.BringToFront()
                                                     End If
 
@@ -327,7 +330,7 @@ Public Class W_BatchNTFSVarPostv2
                 End If
             End With
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
         End Try
 
@@ -349,7 +352,7 @@ Public Class W_BatchNTFSVarPostv2
                 End If
             End With
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
         End Try
 
@@ -471,7 +474,7 @@ Public Class W_BatchNTFSVarPostv2
                     ' Edited but never named: a prompt is needed only if the typed name already
                     ' exists.
                     If pclsBatchNTFSVarPostV2.gf_RetrieveRecord(dgvDetails, cboBatch, cboTemplate, chkAllTemplate, ChkAll, chkTemplatePlan, bRetrieveRecord, chkShowAll, True) = True Then
-                        If blnCopy = False Then bRetrieveData = True
+                        If blnCopy = False Then bRetrieveData = True Else bResult = True
                     Else
                         bRetrieveData = False
                     End If
