@@ -213,7 +213,7 @@ Partial Public Class W_NTA_TemplateSetup
                                             .Rows.RemoveAt(.CurrentRow.Index)
                                         End If
                                     Catch ex As Exception
-
+                                        pclsError.gf_ErrorHandler(ex.Message, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation, True)
                                     End Try
                                     Me.Refresh()
                                 End If
@@ -254,7 +254,7 @@ Partial Public Class W_NTA_TemplateSetup
                                                 Next
                                             End If
                                             Dim drowAgainstRowOpt() As DataRow
-                                            drowAgainstRowOpt = dtblRowOption.Select("RowCode = '" & .Rows(intRow).Cells("No").Value & "'")
+                                            drowAgainstRowOpt = dtblRowOption.Select("RowCode = '" & .Rows(intCol).Cells("No").Value & "'")
                                             If drowAgainstRowOpt.Length > 0 Then
                                                 For intIndex As Integer = drowAgainstRowOpt.Length - 1 To 0 Step -1
                                                     drowAgainstRowOpt(intIndex).Delete()
@@ -355,7 +355,13 @@ Partial Public Class W_NTA_TemplateSetup
                                         Me.Enabled = True
                                         Threading.Thread.Sleep(1000)
                                     Catch ex As Exception
-                                        Thread.ResetAbort()
+                                        CType(Me.dgFormula, System.ComponentModel.ISupportInitialize).EndInit()
+                                        Me.dgFormula.ResumeLayout(False)
+                                        Me.ResumeLayout(False)
+                                        Me.Enabled = True
+                                        If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                                            Thread.ResetAbort()
+                                        End If
                                         Thread.Sleep(1000)
                                         SplashFrom.LoadingCircle1.Active = False
                                     Finally
