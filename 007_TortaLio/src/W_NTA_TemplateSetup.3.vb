@@ -29,9 +29,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
 
                     'Get the starting index for copy from column
                     For Z As Integer = strColoumnCodeOriginal.Length - 1 To 0 Step -1
-                        ' The loop runs right to left and each pass replaces the value, so the
-                        ' character at index 0 decides the result.
-                        lngColumnIndex = Asc(strColoumnCodeOriginal.Chars(Z)) - 65
+                        lngColumnIndex += Asc(strColoumnCodeOriginal.Chars(Z)) - 65
                         If strColoumnCodeOriginal.Chars(Z).ToString.ToLower = "a" Then
                             lngColumnIndex += 91
                         End If
@@ -138,7 +136,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
 
                                 lngNewPosition = 0
                                 ' Each 91 taken off adds a leading "A" before the final letter.
-                                lngNewPosition = CInt(lngEndWork / 91)
+                                lngNewPosition = lngEndWork \ 91
 
                                 If lngNewPosition > 0 Then
                                     For X1 As Integer = 1 To lngNewPosition
@@ -163,6 +161,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
                                     End If
                                 Next
 
+                                If lngLowEscalation > 0 Then
                                 ' The SUM branch rewrites only the first two references, and
                                 ' everything after the second is copied as is below.
                                 For J As Integer = lngLowEscalation + 1 To strColumnCodeList.Length - 1
@@ -213,7 +212,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
                                 End If
 
                                 lngNewPosition = 0
-                                lngNewPosition = CInt(lngEndWork / 91)
+                                lngNewPosition = lngEndWork \ 91
 
                                 If lngNewPosition > 0 Then
                                     For X1 As Integer = 1 To lngNewPosition
@@ -226,6 +225,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
                                 For j As Integer = lngStartIndex To strColumnCodeList.Length - 1
                                     strFormulaData &= strFormula.Chars(j)
                                 Next
+                                End If
 
                                 ' Writes happen only when blnValidated is False, and refusals only
                                 ' when it is True. So a refused check leaves every row unchanged.
@@ -246,7 +246,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
                                             If j - 1 > -1 Then
                                                 If strColumnCodeList.Chars(j - 1) <> "l" Then
                                                     lngLowEscalation = j
-                                                    Dim lngEscalation As Integer = 0
+                                                    Dim lngEscalation As Integer = strColumnCodeList.Length - 1
                                                     For J2 As Integer = j + 1 To strColumnCodeList.Length - 1
                                                         If strColumnCodeList.Chars(J2) <> "1" Then
                                                             lngEscalation = J2 - 1
@@ -295,7 +295,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
                                                     End If
 
                                                     lngNewPosition = 0
-                                                    lngNewPosition = CInt(lngEndWork / 91)
+                                                    lngNewPosition = lngEndWork \ 91
 
                                                     If lngNewPosition > 0 Then
                                                         For X1 As Integer = 1 To lngNewPosition
