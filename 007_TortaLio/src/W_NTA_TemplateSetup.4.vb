@@ -214,7 +214,9 @@ Partial Public Class W_NTA_TemplateSetup
                     End If
                 Next
             End If
+            Return True
         Catch ex As Exception
+            Return False
         Finally
 
         End Try
