@@ -27,7 +27,7 @@ Partial Public Class W_NTA_TemplateSetup
 
                 ' Letters B to Z give 1 to 25 and an A gives 91, for example C gives 2.
                 For i = strStartColumnCode.Length - 1 To 0 Step -1
-                    iStartRowColumnCode = Asc(strStartColumnCode.Chars(i)) - 65
+                    iStartRowColumnCode += Asc(strStartColumnCode.Chars(i)) - 65
                     'Check wether i get one A or more (AA... or AAA....)
                     If strStartColumnCode.Chars(i).ToString.ToLower = "a" Then
                         iStartRowColumnCode += 91
@@ -110,7 +110,7 @@ Partial Public Class W_NTA_TemplateSetup
                             Dim iCount As Integer = 0
                             ' Each full 91 becomes a leading "A", the inverse of the 91 added for
                             ' an A when the code is read.
-                            iCount = iDifferenceFormula / 91
+                            iCount = iDifferenceFormula \ 91
                             If iCount > 0 Then
                                 For ii = 1 To iCount
                                     iDifferenceFormula = iDifferenceFormula - 91
@@ -131,6 +131,7 @@ Partial Public Class W_NTA_TemplateSetup
                                 End If
                             Next
 
+                            If iIndexChar2 > 0 Then
                             For ii = iIndexChar2 + 1 To strTemp.Length - 1
                                 If strTemp(ii) <> "1" Then
                                     iIndexChar1 = ii
@@ -168,7 +169,7 @@ Partial Public Class W_NTA_TemplateSetup
                                 Exit Function
                             End If
                             iCount = 0
-                            iCount = iDifferenceFormula / 91
+                            iCount = iDifferenceFormula \ 91
                             If iCount > 0 Then
                                 For ii = 1 To iCount
                                     iDifferenceFormula = iDifferenceFormula - 91
@@ -181,6 +182,7 @@ Partial Public Class W_NTA_TemplateSetup
                             For ii = iIndexChar1 To strTemp.Length - 1
                                 strFormulaNewColumnCode &= strOldFormula.Chars(ii)
                             Next
+                            End If
 
                             drExtra(i).Item("Formula") = strFormulaNewColumnCode
                         Else
@@ -203,7 +205,7 @@ Partial Public Class W_NTA_TemplateSetup
                                             'If previous character is l symbol just skip it
                                             If strTemp(ii - 1) <> "l" Then
                                                 iIndexChar2 = ii
-                                                iIndexChar3 = 0
+                                                iIndexChar3 = strTemp.Length - 1
                                                 'Get the 1st In the condition 
                                                 'ex: condition l1:l2, if first is l1 get the  condition 2
                                                 For iPos = iIndexChar2 + 1 To strTemp.Length - 1
@@ -239,7 +241,7 @@ Partial Public Class W_NTA_TemplateSetup
                                                     Exit Function
                                                 End If
                                                 Dim iCount As Integer = 0
-                                                iCount = iDifferenceFormula / 91
+                                                iCount = iDifferenceFormula \ 91
                                                 If iCount > 0 Then
                                                     For iPos = 1 To iCount
                                                         iDifferenceFormula = iDifferenceFormula - 91
