@@ -141,9 +141,9 @@ Partial Public Class W_NTFS_TemplateSetup
                 ' the loaded code, name, header and comments.
                 For i = 0 To .RowCount - 1
                     If .Rows(i).Cells("Select").Value = True Then
-                        txtReportCode.Text = CStr(.Rows(i).Cells("Notes_Main_Code").Value)
+                        txtReportCode.Text = IsDBStrNull(.Rows(i).Cells("Notes_Main_Code").Value)
                         txtReportCode.Tag = .Rows(i).Cells("Fin_Notes_Code").Value
-                        txtReportName.Text = CStr(.Rows(i).Cells("Notes_Main_Description").Value)
+                        txtReportName.Text = IsDBStrNull(.Rows(i).Cells("Notes_Main_Description").Value)
                         ' Header and comments go through IsDBStrNull, so a null cell loads as a
                         ' string rather than DBNull.
                         sHeader = IsDBStrNull(.Rows(i).Cells("Header").Value)
