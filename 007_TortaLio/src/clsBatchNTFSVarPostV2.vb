@@ -196,7 +196,8 @@ Public Class clsBatchNTFSVarPostV2
             dgvSummary.RowHeadersVisible = False
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_dgvInitialize = False
         End Try
 
     End Function
@@ -623,6 +624,8 @@ Public Class clsBatchNTFSVarPostV2
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_RetrieveRecord = False
         End Try
     End Function
 
@@ -700,6 +703,8 @@ Public Class clsBatchNTFSVarPostV2
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_ReversePreviousJournal = False
         End Try
 
     End Function
