@@ -193,7 +193,7 @@ Public Class clsBatchNTFSVariancePost
 
 
         Catch ex As Exception
-
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -567,6 +567,8 @@ Public Class clsBatchNTFSVariancePost
             End If
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
@@ -634,6 +636,8 @@ Public Class clsBatchNTFSVariancePost
             End If
 
         Catch ex As Exception
+            gf_ReversePreviousJournal = False
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
