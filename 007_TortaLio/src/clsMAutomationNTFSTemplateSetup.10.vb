@@ -81,7 +81,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                                     End If
 
                                     'FromCOA
-                                    strFromCOA = pclsWNTATemplateSetup.gf_ImportRetrieveCOARecord(Trim(.Rows(lngLoop).Item("RangeFrom")))
+                                    strFromCOA = pclsWNTATemplateSetup.gf_ImportRetrieveCOARecord(Trim(IsDBStrNull(.Rows(lngLoop).Item("RangeFrom"))))
 
                                     'If FromCOA exists
                                     If blnValid Then
@@ -90,7 +90,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                                         ' failure, but the error is logged only while the row is
                                         ' still valid.
                                         If strFromCOA = "0" Then
-                                            ErrFromCOA = "From account code range ‘" & Trim(.Rows(lngLoop).Item("RangeFrom")) & "’ doesn’t exists on system"
+                                            ErrFromCOA = "From account code range ‘" & Trim(IsDBStrNull(.Rows(lngLoop).Item("RangeFrom"))) & "’ doesn’t exists on system"
                                             ps_ImportNTFSExcelValidation(tblErrorLog, "E", (lngLoop + 1), sOriWsName, enumNTFSImportError.InvalidValue, "from range")
                                             gf_ValidatedImportAccountExcel = False
                                             blnValid = False
@@ -99,13 +99,13 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
 
 
                                     'ToCOA
-                                    strToCOA = pclsWNTATemplateSetup.gf_ImportRetrieveCOARecord(Trim(.Rows(lngLoop).Item("RangeTo")))
+                                    strToCOA = pclsWNTATemplateSetup.gf_ImportRetrieveCOARecord(Trim(IsDBStrNull(.Rows(lngLoop).Item("RangeTo"))))
 
                                     ' Only one error per row is logged along the From, To and
                                     ' order chain, because each step requires blnValid.
                                     If blnValid Then
                                         If strToCOA = "0" Then
-                                            ErrToCOA = "To account code range ‘" & Trim(.Rows(lngLoop).Item("RangeTo")) & "’ doesn’t exists on system"
+                                            ErrToCOA = "To account code range ‘" & Trim(IsDBStrNull(.Rows(lngLoop).Item("RangeTo"))) & "’ doesn’t exists on system"
                                             ps_ImportNTFSExcelValidation(tblErrorLog, "F", (lngLoop + 1), sOriWsName, enumNTFSImportError.InvalidValue, "to range")
                                             gf_ValidatedImportAccountExcel = False
                                             blnValid = False
@@ -380,9 +380,8 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                                                 strSectionCode = drSectionCode(0)("Fin_Notes_Section_Code")
                                             End If
 
-                                            ' When tblTable is empty this check is skipped. The
-                                            ' copy below then finds no source rows, so nothing is
-                                            ' added for the row and no error is logged.
+                                            ' When tblTable is empty there is no section-account
+                                            ' row to copy, so the row is rejected and logged.
                                             If tblTable.Rows.Count > 0 Then
                                                 ' At least one section-account row must exist in the
                                                 ' same subcategory and section under a different
@@ -397,6 +396,10 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                                                     gf_ValidatedImportAccountExcel = False
                                                     blnValid = False
                                                 End If
+                                            Else
+                                                ps_ImportNTFSExcelValidation(tblErrorLog, "K", (lngLoop + 1), sOriWsName, enumNTFSImportError.SectionAccountError, "SameAsSectionAccErr")
+                                                gf_ValidatedImportAccountExcel = False
+                                                blnValid = False
                                             End If
                                         End If
 
