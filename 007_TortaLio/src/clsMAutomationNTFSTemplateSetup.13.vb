@@ -77,7 +77,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
 
                         If Isvalid = True Then
                             'Flag="E" for check same sub category
-                            If (Trim(tblT.Rows(K)("SubCatCode")) = Trim(tblT.Rows(K)("SourceSubCatCode")) And Trim(tblT.Rows(K)("SubCat")) = Trim(tblT.Rows(K)("SourceSubCat"))) Then
+                            If (Trim(IsDBStrNull(tblT.Rows(K)("SubCatCode"))) = Trim(IsDBStrNull(tblT.Rows(K)("SourceSubCatCode"))) And Trim(IsDBStrNull(tblT.Rows(K)("SubCat"))) = Trim(IsDBStrNull(tblT.Rows(K)("SourceSubCat")))) Then
                                 ' Error rows use K + 1, so the first data row is reported as row
                                 ' 1.
                                 Call ps_ImportNTFSExcelValidation(tblErrorLog, "A", K + 1, sOriWsName, 18, "")
@@ -92,7 +92,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                         ' This runs even when the row is already invalid, so the source error is
                         ' also logged. It supplies lColValue, which the lookups and the saved row
                         ' use as the source sub category code.
-                        If gf_ValidatedNTFSSubCat(Trim(tblT.Rows(K)("SourceSubCatCode")), Trim(tblT.Rows(K)("SourceSubCat")), lColValue) = False Then
+                        If gf_ValidatedNTFSSubCat(Trim(IsDBStrNull(tblT.Rows(K)("SourceSubCatCode"))), Trim(IsDBStrNull(tblT.Rows(K)("SourceSubCat"))), lColValue) = False Then
                             Call ps_ImportNTFSExcelValidation(tblErrorLog, "E", K + 1, sOriWsName, 14, "NTFS sub category (source)")
                             gf_ValidatedImportRowTotalExcel = False
                             Isvalid = False
@@ -292,7 +292,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
 
                         If Isvalid = True Then
                             'Flag="E" for check same sub category
-                            If (Trim(tblT.Rows(K)("SubTranxCode")) = Trim(tblT.Rows(K)("SourceSubTranxCode")) And Trim(tblT.Rows(K)("SubTranx")) = Trim(tblT.Rows(K)("SourceSubTranx"))) Then
+                            If (Trim(IsDBStrNull(tblT.Rows(K)("SubTranxCode"))) = Trim(IsDBStrNull(tblT.Rows(K)("SourceSubTranxCode"))) And Trim(IsDBStrNull(tblT.Rows(K)("SubTranx"))) = Trim(IsDBStrNull(tblT.Rows(K)("SourceSubTranx")))) Then
                                 Call ps_ImportNTFSExcelValidation(tblErrorLog, "C", K + 1, sOriWsName, 18, "")
                                 Call ps_ImportNTFSExcelValidation(tblErrorLog, "D", K + 1, sOriWsName, 18, "")
                                 Call ps_ImportNTFSExcelValidation(tblErrorLog, "E", K + 1, sOriWsName, 18, "")
@@ -305,7 +305,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                         ' This runs even when the row is already invalid. It supplies lColValue,
                         ' which the lookups and the saved row use as the source sub transaction
                         ' code.
-                        If gf_ValidatedNTFSSubTranx(Trim(tblT.Rows(K)("SourceSubTranxCode")), Trim(tblT.Rows(K)("SourceSubTranx")), lColValue) = False Then
+                        If gf_ValidatedNTFSSubTranx(Trim(IsDBStrNull(tblT.Rows(K)("SourceSubTranxCode"))), Trim(IsDBStrNull(tblT.Rows(K)("SourceSubTranx"))), lColValue) = False Then
                             Call ps_ImportNTFSExcelValidation(tblErrorLog, "E", K + 1, sOriWsName, 14, "NTFS sub transaction (source)")
                             gf_ValidatedImportColTotalExcel = False
                             Isvalid = False
