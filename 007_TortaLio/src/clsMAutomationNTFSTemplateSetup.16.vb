@@ -92,14 +92,14 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                                                 End If
                                             End With
 
-                                            'Row Index checking
-                                            Dim drSelect2() As DataRow = dtblValidate.Select("RowIndex='" & iRowIndex & "'")
-                                            If drSelect2.Length > 0 Then
-                                                iRowIndex = iRowIndex + 1
-                                            Else
-                                                iRowIndex = 13 'exit loop
-                                            End If
                                         Next
+                                        'Row Index checking
+                                        Dim drSelect2() As DataRow = dtblValidate.Select("RowIndex='" & iRowIndex & "'")
+                                        If drSelect2.Length > 0 Then
+                                            iRowIndex = iRowIndex + 1
+                                        Else
+                                            iRowIndex = 13 'exit loop
+                                        End If
                                     Else
                                         iRowIndex = 13 'exit loop
                                     End If
@@ -296,7 +296,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
 
     ''' <summary>
     ''' True when the code is already used in this group with a different description. A database
-    ''' error returns False, which reads as no duplicate.
+    ''' error is reported and returns True, so the code is not accepted.
     ''' </summary>
     Private Function gf_ValidatedTemplateDuplicated(ByRef sCode As String, ByRef sDesc As String) As Boolean
         Try
@@ -325,13 +325,14 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedTemplateDuplicated = False
+            Call gclsError.gf_ErrorHandler(ex, False)
+            gf_ValidatedTemplateDuplicated = True
         End Try
     End Function
 
     ''' <summary>
     ''' The mirror check: True when the description is already used in this group under another
-    ''' code. A database error returns False here as well.
+    ''' code. A database error is reported and returns True here as well.
     ''' </summary>
     Private Function gf_ValidatedTemplateDescDuplicated(ByRef sCode As String, ByRef sDesc As String) As Boolean
         Try
@@ -360,7 +361,8 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedTemplateDescDuplicated = False
+            Call gclsError.gf_ErrorHandler(ex, False)
+            gf_ValidatedTemplateDescDuplicated = True
         End Try
     End Function
 
