@@ -69,9 +69,12 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                     End With
                 End If
             End With
+        Catch ex As SqlException
+            Throw
         Catch ex As Exception
-            ' Any exception, from the query or from reading the rows, is reported only as False,
-            ' the same result as an unknown description.
+            ' A database error from the query is passed on to the caller. Any other exception,
+            ' such as from reading the rows, is reported only as False, the same result as an
+            ' unknown description.
             Return False
         End Try
     End Function
@@ -118,6 +121,8 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                     End With
                 End If
             End With
+        Catch ex As SqlException
+            Throw
         Catch ex As Exception
             Return False
         End Try
@@ -163,6 +168,8 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                     End With
                 End If
             End With
+        Catch ex As SqlException
+            Throw
         Catch ex As Exception
             Return False
         End Try
@@ -211,6 +218,8 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                     End With
                 End If
             End With
+        Catch ex As SqlException
+            Throw
         Catch ex As Exception
             Return False
         End Try
@@ -257,6 +266,8 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                     End With
                 End If
             End With
+        Catch ex As SqlException
+            Throw
         Catch ex As Exception
             Return False
         End Try
@@ -303,6 +314,8 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                     End With
                 End If
             End With
+        Catch ex As SqlException
+            Throw
         Catch ex As Exception
             Return False
         End Try
