@@ -51,10 +51,10 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                 lstrExportName = String.Concat("NTFS Template Setup_", cboTemplate.Text, "_", FMergeBusiness.clsData.GroupName)
             Else
                 Dim CheckName = lstrExportName
-                ' .xlsx must be stripped before .xls. Done the other way, "Budget.xlsx" would
-                ' become "Budgetx", because ".xls" matches first and leaves the trailing x behind.
-                CheckName = Regex.Replace(CheckName, ".xlsx", "", RegexOptions.IgnoreCase)
-                CheckName = Regex.Replace(CheckName, ".xls", "", RegexOptions.IgnoreCase)
+                ' .xlsx is stripped before .xls, and each only when it ends the name, so letters
+                ' elsewhere in the name are kept.
+                CheckName = Regex.Replace(CheckName, "\.xlsx$", "", RegexOptions.IgnoreCase)
+                CheckName = Regex.Replace(CheckName, "\.xls$", "", RegexOptions.IgnoreCase)
                 lstrExportName = CheckName
             End If
             ' Special characters are replaced after the extension is stripped. The same cleaned
