@@ -250,9 +250,11 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                             Next
                             ' The cell shows the parameter description, while its Tag keeps the
                             ' ParameterID, matching the "ParameterID" tag set on these columns.
-                            dgFormula.Rows(lintFoundRow).Cells(lintCol).Value = .Rows(lintRow)("Row_ValuesDesc")
-                            dgFormula.Rows(lintFoundRow).Cells(lintCol).Tag = .Rows(lintRow)("Row_Values")
-                            dgFormula.Rows(lintFoundRow).Cells(lintCol).Style.ForeColor = Color.RoyalBlue
+                            If lintCol > 0 AndAlso lintFoundRow > 0 Then
+                                dgFormula.Rows(lintFoundRow).Cells(lintCol).Value = .Rows(lintRow)("Row_ValuesDesc")
+                                dgFormula.Rows(lintFoundRow).Cells(lintCol).Tag = .Rows(lintRow)("Row_Values")
+                                dgFormula.Rows(lintFoundRow).Cells(lintCol).Style.ForeColor = Color.RoyalBlue
+                            End If
 
                         End If
                     Next
