@@ -69,6 +69,8 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
         Dim strHeaderSetupCode As String
         Dim strExcelPath As Object
         Dim strFileName As String
+        Dim APPExcel As Excel.Application = Nothing
+        Dim WkBook As Excel.Workbook = Nothing
 
         Try
             '****************************** Begin of Preparation ******************************
@@ -124,9 +126,9 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
             strFileName = ""
             intIndex = 0
 
-            ' This is a case-sensitive search for ".xls" anywhere in the path. "Notes.xlsx" is
+            ' This is a case-insensitive search for ".xls" in the file extension. "Notes.xlsx" is
             ' left as it is, while "Notes" becomes "Notes.xls".
-            intIndex = strExcelPath.IndexOf(".xls")
+            intIndex = System.IO.Path.GetExtension(CStr(strExcelPath)).IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intIndex = -1 Then
                 strExcelPath = strExcelPath & ".xls"
             End If
@@ -139,11 +141,10 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
 
             ' From this point until the kill at the end of the sheet reading, every exit path
             ' calls gf_KillExcelProcess on this instance and workbook.
-            Dim APPExcel As Excel.Application = New Excel.ApplicationClass
+            APPExcel = New Excel.ApplicationClass
             ' This makes the instance ignore DDE requests, so a workbook the user opens from
             ' Explorer during the import is not opened in this hidden instance.
             APPExcel.IgnoreRemoteRequests = True
-            Dim WkBook As Excel.Workbook
             Dim WkSheetle As Excel.Worksheet
 
             WkBook = APPExcel.Workbooks.Open(strExcelPath)
@@ -302,6 +303,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
             'Delete worksheet
             pclsAutomationCOA.gf_DeleteErrorWs(APPExcel, WkBook, WkSheetle, strExcelPath, strErrorWsNme)
             clsExtended.gf_KillExcelProcess(APPExcel, WkBook)
+            APPExcel = Nothing
 
             '*****************************************************************************************
             '*****************************************************************************************
@@ -935,6 +937,13 @@ Reject:
             ' returns False.
             gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
             blnRet = False
+            If Not APPExcel Is Nothing Then
+                If WkBook Is Nothing Then
+                    APPExcel.Quit()
+                Else
+                    clsExtended.gf_KillExcelProcess(APPExcel, WkBook)
+                End If
+            End If
         End Try
 
         Return blnRet
