@@ -75,7 +75,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                                     End If
 
                                     '[ Check if first character of Code is a Space ]
-                                    strCNT = Trim(.Rows(lifCon).Item("Code").ToString).Substring(0, 1)
+                                    strCNT = .Rows(lifCon).Item("Code").ToString.Substring(0, 1)
                                     If strCNT = " " Then
                                         Call ps_ImportNTFSExcelValidation(tblErrorLog, "A", lifCon + 1, _
                                                            sOriWsName, 2, "NTFS Template Code")
@@ -109,7 +109,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                                         End If
 
                                         '[ Check if first character of Category Description is a Space ]
-                                        strCNT = Trim(.Rows(lifCon).Item("Description").ToString).Substring(0, 1)
+                                        strCNT = .Rows(lifCon).Item("Description").ToString.Substring(0, 1)
                                         If strCNT = " " Then
                                             Call ps_ImportNTFSExcelValidation(tblErrorLog, "B", lifCon + 1, _
                                                                sOriWsName, 2, "NTFS Template")
