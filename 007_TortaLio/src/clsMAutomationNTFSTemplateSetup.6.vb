@@ -134,13 +134,15 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
     End Sub
 
     Private Function gf_ExportErrorWorkSheet(ByRef strLocation As String, ByRef tblErrorLog As DataTable, ByRef sErrorWsName As String) As Boolean
+        Dim ExcelApp As Microsoft.Office.Interop.Excel.Application = Nothing
+        Dim MyBook As Microsoft.Office.Interop.Excel.Workbook = Nothing
         Try
             ' This is a separate Excel instance. IgnoreRemoteRequests stops other DDE requests
             ' from being routed to it while it is working.
-            Dim ExcelApp As Microsoft.Office.Interop.Excel.Application = New Microsoft.Office.Interop.Excel.ApplicationClass()
+            ExcelApp = New Microsoft.Office.Interop.Excel.ApplicationClass()
             ExcelApp.IgnoreRemoteRequests = True
             'Open book that is now locked
-            Dim MyBook As Microsoft.Office.Interop.Excel.Workbook = ExcelApp.Workbooks.Open(strLocation)
+            MyBook = ExcelApp.Workbooks.Open(strLocation)
             ' The new sheet goes after the last worksheet, so the last worksheet is then the new
             ' sheet.
             MyBook.Sheets.Add(After:=MyBook.Worksheets(MyBook.Worksheets.Count))
@@ -232,9 +234,17 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
             ExcelApp.DisplayAlerts = True
 
             clsExtended.gf_KillExcelProcess(ExcelApp, MyBook)
+            gf_ExportErrorWorkSheet = True
   
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, False)
+            If MyBook IsNot Nothing Then
+                ExcelApp.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(ExcelApp, MyBook)
+            ElseIf ExcelApp IsNot Nothing Then
+                ExcelApp.Quit()
+            End If
+            gf_ExportErrorWorkSheet = False
         End Try
     End Function
 
