@@ -398,7 +398,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup : Inherits clsData
 
                                                         ' The message names the setup worksheet chosen by
                                                         ' the case above.
-                                                        strMsg = "System cannot detect any setting for this cell in " & strWsName & "worksheet."
+                                                        strMsg = "System cannot detect any setting for this cell in " & strWsName & " worksheet."
 
                                                         ' A setup dataset with no table skips this check. A
                                                         ' table with no rows fails every cell that needs it.
