@@ -665,13 +665,14 @@ Public Class clsMNTAJournal
                         iError = 0
 
                         ' Compares every pair of real rows on cell key and account key, and only
-                        ' the earlier row of a pair is marked. Blank keys compare equal too, so
-                        ' two fully blank rows are reported as a duplicate.
+                        ' the earlier row of a pair is marked. Rows with no cell key are not
+                        ' compared, as saving skips them.
                         For ctr = 0 To .Rows.Count - 2
                             Try
                                 For ctr2 = .Rows.Count - 2 To ctr + 1 Step -1
 
-                                    If clsExtended.IsDBStrNull(.Rows(ctr).Cells("Cell").Tag) = clsExtended.IsDBStrNull(.Rows(ctr2).Cells("Cell").Tag) And _
+                                    If clsExtended.IsDBStrNull(.Rows(ctr).Cells("Cell").Tag) > "" And _
+                                        clsExtended.IsDBStrNull(.Rows(ctr).Cells("Cell").Tag) = clsExtended.IsDBStrNull(.Rows(ctr2).Cells("Cell").Tag) And _
                                         clsExtended.IsDBStrNull(.Rows(ctr).Cells("Code").Tag) = clsExtended.IsDBStrNull(.Rows(ctr2).Cells("Code").Tag) Then
 
                                         .Rows(ctr).Cells("Cell").ErrorText = clsError.resourcesError.GetString("DuplicateCellNCOA")
@@ -1022,7 +1023,11 @@ Public Class clsMNTAJournal
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            If dgvDetails.SelectedCells.Count > 0 Then
+                dgvDetails.SelectedCells(0).Tag = ""
+                dgvDetails.SelectedCells(0).Value = ""
+            End If
         End Try
 
     End Sub
@@ -1081,6 +1086,7 @@ Public Class clsMNTAJournal
                 ' committing its own.
                 If Not gf_DeleteRecord(sFinCode, 0, False, False) Then
                     clsConnection.gf_RollbackTrans()
+                    gf_SaveRecord = False
                     Exit Function
                 End If
 
