@@ -173,6 +173,7 @@ Public Class clsMNTFSConversion
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -199,7 +200,10 @@ Public Class clsMNTFSConversion
                 Exit Function
             Else
                 iCountValidated = 0
-                Call gf_Validate(sFinSubCategoryCode, iCountValidated)
+                If gf_Validate(sFinSubCategoryCode, iCountValidated) = False Then
+                    gf_Validate = False
+                    Exit Function
+                End If
                 If iCountValidated > 0 Then
                     gclsError.gf_ErrorHandler("LevelThreeFour", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                     gf_Validate = False
@@ -351,6 +355,7 @@ Public Class clsMNTFSConversion
 
         Catch ex As Exception
             gf_RetrieveExistingCode = ""
+            Throw
         End Try
     End Function
 
