@@ -108,6 +108,8 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
                 .ReturnValue = "Notes_Main_Description"
             End With
 
+            gf_IntializeForm = True
+
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
             Exit Function
@@ -262,6 +264,7 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
+            gf_Validate = False
             Exit Function
         End Try
     End Function
@@ -326,6 +329,7 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
+            gf_Validate = False
             Exit Function
         End Try
     End Function
