@@ -277,7 +277,7 @@ Public Class clsMNTFSConversionSubTranx
         Catch eX As Exception
             gclsError.gf_ErrorHandler(eX, False)
 
-            Return bIsValidate
+            Return False
         End Try
 
     End Function
@@ -359,7 +359,7 @@ Public Class clsMNTFSConversionSubTranx
         Catch eX As Exception
             gclsError.gf_ErrorHandler(eX, False)
 
-            Return bIsValidate
+            Return False
         End Try
 
     End Function
