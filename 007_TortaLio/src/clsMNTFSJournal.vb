@@ -575,13 +575,14 @@ Public Class clsMNTFSJournal
                         iCountInvalidRow = 0
                         ' Each data row is compared with every later data row, both keyed by tag.
                         ' Only the earlier row of a matching pair gets the error text. For
-                        ' example, if rows 0 and 2 match, row 0 is flagged. Two rows whose tags
-                        ' are both empty also count as a matching pair.
+                        ' example, if rows 0 and 2 match, row 0 is flagged. Rows whose Cell tag
+                        ' is empty are blank and are not compared.
                         For iCountContinue = 0 To .Rows.Count - 2
                             Try
                                 Dim iCountCheckCont As Integer
                                 For iCountCheckCont = .Rows.Count - 2 To iCountContinue + 1 Step -1
-                                    If IsDBStrNull(.Rows(iCountContinue).Cells("Cell").Tag) = IsDBStrNull(.Rows(iCountCheckCont).Cells("Cell").Tag) And _
+                                    If IsDBStrNull(.Rows(iCountContinue).Cells("Cell").Tag) > "" And _
+                                       IsDBStrNull(.Rows(iCountContinue).Cells("Cell").Tag) = IsDBStrNull(.Rows(iCountCheckCont).Cells("Cell").Tag) And _
                                        IsDBStrNull(.Rows(iCountContinue).Cells("Code").Tag) = IsDBStrNull(.Rows(iCountCheckCont).Cells("Code").Tag) Then
                                         .Rows(iCountContinue).Cells("Cell").ErrorText = clsError.resourcesError.GetString("DuplicateCellNCOA")
                                         iCountInvalidRow = iCountInvalidRow + 1
@@ -863,7 +864,9 @@ Public Class clsMNTFSJournal
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            dgvDetails.Item(iCol, iRow).Tag = ""
+            dgvDetails.Item(iCol, iRow).Value = ""
         End Try
     End Sub
 
