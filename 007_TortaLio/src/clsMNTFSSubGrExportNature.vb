@@ -494,7 +494,7 @@ Public Class clsMNTFSSubGrExportNature
                 ' again from the screen.
                 If gf_DeleteRecord(sFinCode, 0, False, False, sFormName) = False Then
                     clsConnection.gf_RollbackTrans()
-                    Exit Function
+                    Return False
                 End If
                 sStatus = "Update"
             End If
