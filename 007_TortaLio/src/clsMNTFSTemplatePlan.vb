@@ -417,6 +417,7 @@ Public Class clsMNTFSTemplatePlan
 
         Catch oExcept As Exception
             gclsError.gf_ErrorHandler(oExcept)
+            gf_SaveRecord = False
         End Try
     End Function
 
