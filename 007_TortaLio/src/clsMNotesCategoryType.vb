@@ -65,6 +65,8 @@ Public Class clsMNotesCategoryType
                 .Columns("Description").Width = 250
 
             End With
+
+            gf_IntializeForm = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -212,6 +214,7 @@ Public Class clsMNotesCategoryType
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -319,6 +322,8 @@ Public Class clsMNotesCategoryType
             End If
 
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSPName, paramFinCatTypeCode, paramGroupCode, paramCode, paramDescription, paramLoginId, IIf(sFinCategoryTypeCode = "", paramNewCode, Nothing))
+
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
