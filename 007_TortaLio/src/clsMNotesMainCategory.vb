@@ -82,6 +82,8 @@ Public Class clsMNotesMainCategory
                 .ReturnValue = "Description"
             End With
 
+            gf_IntializeForm = True
+
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -271,6 +273,7 @@ Public Class clsMNotesMainCategory
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
 
         End Try
     End Function
@@ -414,6 +417,7 @@ Public Class clsMNotesMainCategory
                                                                        spLoginID, _
                                                                        IIf(sFinMainCategoryCode = "", spFinancialCode, Nothing) _
                                                                        })
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
