@@ -186,6 +186,7 @@ Public Class clsMNotesSection
             Exit Function
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
     Public Overloads Function gf_Validate(ByRef sFinNotesSectionCode As String) As Boolean
@@ -298,6 +299,8 @@ Public Class clsMNotesSection
             ' IIf passes Nothing for updates, so the return parameter is sent only on insert.
             gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sStoredProcedureName, _
                                         sParameter1, sParameter2, sParameter4, sParameter5, sParameter6, IIf(sFinNotesSectionCode = "", sValue, Nothing))
+
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
