@@ -89,6 +89,8 @@ Public Class clsMNotesSubCategory
                 .ReturnValue = "Description"
             End With
 
+            gf_IntializeForm = True
+
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -264,6 +266,7 @@ Public Class clsMNotesSubCategory
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -284,7 +287,10 @@ Public Class clsMNotesSubCategory
 
             iCountValidated = 0
 
-            gf_Validate(sFinSubCategoryCode, iCountValidated)
+            If Not gf_Validate(sFinSubCategoryCode, iCountValidated) Then
+                gf_Validate = False
+                Exit Function
+            End If
             If iCountValidated > 0 Then
                 gclsError.gf_ErrorHandler("LevelThreeFour", MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
                 gf_Validate = False
