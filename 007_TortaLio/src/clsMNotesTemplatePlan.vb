@@ -515,6 +515,7 @@ ExitFunction:
         Catch ex As Exception
 
             gclsError.gf_ErrorHandler(ex, True)
+            gf_SaveRecord = False
 
         End Try
 
