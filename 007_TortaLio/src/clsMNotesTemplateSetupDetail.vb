@@ -227,14 +227,16 @@ Public Class clsMNotesTemplateSetupDetail
                                     End If
 
                                     Dim aryTest() As DataRow
-                                    ' After each code taken from the previous level, iIndex moves
-                                    ' on if the current level has rows. Otherwise it jumps to 13,
-                                    ' which ends the Do loop.
-                                    aryTest = objDt.Select("RowIndex='" & iIndex & "'")
-                                    If aryTest.Length > 0 Then
-                                        iIndex = (iIndex + 1)
-                                    Else
-                                        iIndex = 13
+                                    ' After the last code taken from the previous level, iIndex
+                                    ' moves on if the current level has rows. Otherwise it jumps
+                                    ' to 13, which ends the Do loop.
+                                    If ii = aryCode.Length - 1 Then
+                                        aryTest = objDt.Select("RowIndex='" & iIndex & "'")
+                                        If aryTest.Length > 0 Then
+                                            iIndex = (iIndex + 1)
+                                        Else
+                                            iIndex = 13
+                                        End If
                                     End If
                                 Next
 
@@ -429,11 +431,13 @@ Public Class clsMNotesTemplateSetupDetail
                                     End If
 
                                     Dim aryTest() As DataRow
-                                    aryTest = objDt.Select("RowIndex='" & iIndex & "'")
-                                    If aryTest.Length > 0 Then
-                                        iIndex = (iIndex + 1)
-                                    Else
-                                        iIndex = 13
+                                    If ii = aryCode.Length - 1 Then
+                                        aryTest = objDt.Select("RowIndex='" & iIndex & "'")
+                                        If aryTest.Length > 0 Then
+                                            iIndex = (iIndex + 1)
+                                        Else
+                                            iIndex = 13
+                                        End If
                                     End If
                                 Next
                             Else
