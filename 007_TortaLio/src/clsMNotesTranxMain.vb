@@ -298,6 +298,7 @@ Public Class clsMNotesTranxMain
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -464,6 +465,7 @@ Public Class clsMNotesTranxMain
                                                      pParam1, pParam2, pParam3, pParam4, pParam5, _
                                                      pParam6, pParam7, pParam9, pParam8, _
                                                      IIf(sFinMainCategoryCode = "", pParam10, Nothing)})
+            gf_SaveRecord = True
 
 
         Catch ex As Exception
