@@ -235,6 +235,7 @@ Public Class clsMNotesTranxSub
             End With
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            Return False
         End Try
     End Function
     ''' <summary>
@@ -250,7 +251,9 @@ Public Class clsMNotesTranxSub
                 Return False
             End If
 
-            gf_Validate(sFinSubCategoryCode, iCountValidated)
+            If gf_Validate(sFinSubCategoryCode, iCountValidated) = False Then
+                Return False
+            End If
             ' Any count above zero blocks the delete and shows the "LevelThreeFour" message.
             If iCountValidated > 0 Then
                 gclsError.gf_ErrorHandler("LevelThreeFour", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
