@@ -671,8 +671,8 @@ Public Class clsMTemplateSetupDetail
                     If mc(K).Value = ")" Then
                         ' Closes are counted downward, so nValidate is opens minus closes so far.
                         ' Going below zero means a ")" came before its "(". For "(A1+B1))" the
-                        ' totals run 1, 0, -1 and the second ")" fails. Only the running total is
-                        ' tested.
+                        ' totals run 1, 0, -1 and the second ")" fails. The final total must also
+                        ' be zero.
                         nRightBracketCount -= 1
                     End If
                     nValidate = nLeftBracketCount + nRightBracketCount
@@ -685,6 +685,14 @@ Public Class clsMTemplateSetupDetail
                         gf_Validate = False : Exit Function
                     End If
                 Next
+                If nValidate <> 0 Then
+                    If txtFormula IsNot Nothing Then
+                        ErrorProvider.SetError(txtFormula, "The formula you typed contains an error")
+                    Else
+                        sErrorText = "The formula you typed contains an error"
+                    End If
+                    gf_Validate = False : Exit Function
+                End If
             End If
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
