@@ -77,6 +77,8 @@ Public Class clsMTemplateSetupRowOption
                 .ReturnValue = strField
             End With
 
+            Return True
+
         Catch ex As Exception
 
         End Try
