@@ -653,7 +653,7 @@ Public Class clsM_NTA_VariancePosting
                 ' passed as False and the note argument as 0.
                 If gf_DeleteRecord(sFinCode, 0, False, False) = False Then
                     FMergeBusiness.clsConnection.gf_RollbackTrans()
-                    Exit Function
+                    Return False
                 End If
             End If
 
