@@ -328,6 +328,7 @@ Public Class clsM_NTFS_VarPostingV2
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -770,6 +771,7 @@ Public Class clsM_NTFS_VarPostingV2
                     ' False and the template code passed is 0.
                     If Not gf_DeleteRecord(sFinCode, 0, False, False, sFormName) Then
                         Call gf_RollbackTrans()
+                        gf_SaveRecord = False
                         Exit Function
                     End If
                     sRecordStatus = "Update"
