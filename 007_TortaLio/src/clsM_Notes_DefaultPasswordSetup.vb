@@ -140,6 +140,7 @@ Public Class clsM_Notes_DefaultPasswordSetup
                                                      IIf(sFinCode = "", sqlPrmFinDefPasKeyReturn, Nothing)}
 
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strSPName, sqlPrmAry)
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -216,6 +217,7 @@ Public Class clsM_Notes_DefaultPasswordSetup
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
+            gf_DeleteRecord = False
         End Try
     End Function
 
@@ -362,6 +364,7 @@ Public Class clsM_Notes_DefaultPasswordSetup
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
             Exit Function
         End Try
     End Function
