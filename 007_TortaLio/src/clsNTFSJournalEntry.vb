@@ -386,7 +386,7 @@ Public Class clsNTFSJournalEntry
 
             With dgvDetails
                 For iLoop = 0 To .Rows.Count - 1
-                    If CStr(.Rows(0).Cells(0).Value) > "" Then
+                    If CStr(.Rows(iLoop).Cells(0).Value) > "" Then
                         If Not (.Rows(iLoop).Cells("Total").Value Is Nothing) And Not (IsDBNull(.Rows(iLoop).Cells("Total").Value)) Then
                             txtTotal.Text = CStr(CDbl(txtTotal.Text) + IsDBNumberNull(.Rows(iLoop).Cells("Total").Value))
                         End If
@@ -479,8 +479,8 @@ Public Class clsNTFSJournalEntry
                                 "      CAST(D.Column_Code AS NVARCHAR(20)) + '|' + " & _
                                 "      CAST(E.Row_Code AS NVARCHAR(20)) = '" & Replace(IsDBStrNull(.Item(.SelectedCells(0).ColumnIndex, .SelectedCells(0).RowIndex).Tag), "'", "''") & "'"
                             ' Rows(0) is read without a count check. Any error here, including an
-                            ' empty result, falls into the empty Catch below and leaves the row
-                            ' without a message.
+                            ' empty result, falls into the Catch below, which reports it through
+                            ' gclsError.
                             oDS = clsConnection.gf_ExecuteDataset(strSQL)
 
                             ' The hidden columns 4 and 5 get the separate column and row codes
@@ -508,6 +508,7 @@ Public Class clsNTFSJournalEntry
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         Finally
 
         End Try
