@@ -442,7 +442,7 @@ Public Class clsNTFSV2JournalEntry
             With dgvDetails
                 For iRow As Integer = 0 To .Rows.Count - 1
                     ' Rows with an empty first cell add nothing to the total.
-                    If .Rows(0).Cells(0).Value > "" Then
+                    If .Rows(iRow).Cells(0).Value > "" Then
                         ' Nothing and DBNull totals are skipped. Amounts are signed, debits
                         ' positive and credits negative, so 1500 and -1500 sum to 0.
                         If .Rows(iRow).Cells("Total").Value IsNot Nothing And Not .Rows(iRow).Cells("Total").Value Is DBNull.Value Then
