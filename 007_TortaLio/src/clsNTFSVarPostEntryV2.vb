@@ -508,7 +508,7 @@ Public Class clsNTFSVarPostEntryV2
 
             With dgvDetails
                 For idvCount = 0 To .Rows.Count - 1 Step 1
-                    If .Rows(0).Cells(0).Value > "" Then
+                    If .Rows(idvCount).Cells(0).Value > "" Then
                         If Not .Rows(idvCount).Cells("Total").Value Is Nothing And Not IsDBNull(.Rows(idvCount).Cells("Total").Value) Then
                             txtTotal.Text = CDbl(txtTotal.Text) + IsDBNumberNull(.Rows(idvCount).Cells("Total").Value)
                         End If
