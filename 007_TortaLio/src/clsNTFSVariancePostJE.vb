@@ -552,7 +552,7 @@ Public Class clsNTFSVariancePostJE
             With dgvDetails
 
                 For i = 0 To .Rows.Count - 1
-                    If CStr(.Rows(0).Cells(0).Value) > "" Then
+                    If CStr(.Rows(i).Cells(0).Value) > "" Then
                         If Not (.Rows(i).Cells("Total").Value Is Nothing) And Not (IsDBNull(.Rows(i).Cells("Total").Value)) Then
                             txtTotal.Text += IsDBNumberNull(.Rows(i).Cells("Total").Value)
                         End If
