@@ -67,6 +67,7 @@ Public Class clsNotesJournalErrorTrack
             'cboPeriod setup
             FMergeBusiness.clsExtended.gf_retrieveLookUpPeriod(cboPeriod, "")
             lblPeriod.Text = TransactionYearType
+            gf_IntializeForm = True
         Catch ex As Exception
 
         End Try
@@ -198,6 +199,7 @@ Public Class clsNotesJournalErrorTrack
                 ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, rptObjects, sReportTitle, sTempTBName, sDATASET_NAME, " ", ""))
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
 
         End Try
     End Sub
