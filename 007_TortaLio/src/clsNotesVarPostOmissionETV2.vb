@@ -556,9 +556,11 @@ Public Class clsNotesVarPostOmissionETV2
                         Next
                     Catch ex As Exception
                         Call gf_KillExcelProcess(oExcel, owb)
+                        oExcel = Nothing
+                        Throw
                     End Try
 
-                    Call gf_SaveExcelFile(oExcel, oWorksheet, owb, sLocation, sFileName, pid)
+                    gf_LoadSegmentErrorReport = gf_SaveExcelFile(oExcel, oWorksheet, owb, sLocation, sFileName, pid)
                 Else
                     Call gclsError.gf_ErrorHandler(resourcesError.GetString("NoErrorFound"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
                 End If
@@ -566,10 +568,20 @@ Public Class clsNotesVarPostOmissionETV2
 
 
         Catch ex As Exception
-            ' Only IOException reaches the user as a message. Any other error only makes the
-            ' function return False.
+            If oExcel IsNot Nothing Then
+                If owb Is Nothing Then
+                    oExcel.Quit()
+                    If System.Runtime.InteropServices.Marshal.IsComObject(oExcel) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oExcel)
+                Else
+                    Call gf_KillExcelProcess(oExcel, owb)
+                End If
+            End If
+            ' An IOException is shown as a plain message. Any other error goes to the general
+            ' error handler. The function returns False.
             If ex.GetType.ToString = "System.IO.IOException" Then
                 Call gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
+            Else
+                Call gclsError.gf_ErrorHandler(ex, True)
             End If
             gf_LoadSegmentErrorReport = False
         End Try
