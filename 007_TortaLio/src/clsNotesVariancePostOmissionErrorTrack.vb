@@ -50,7 +50,7 @@ Public Class clsNotesVariancePostOmissionErrorTrack
 
     ''' <summary>
     ''' Each control argument may be Nothing, and that part of the setup is then skipped. Exceptions
-    ''' are swallowed and the function returns False.
+    ''' are reported and the function returns False.
     ''' </summary>
     Public Overloads Function gf_IntializeForm(ByRef dgvSummary As FMerge_DataGridViewEntry, ByRef IEntityType As Integer, ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
         Try
@@ -144,8 +144,10 @@ Public Class clsNotesVariancePostOmissionErrorTrack
                 dgvSummary.RowHeadersVisible = False
 
             End If
+            gf_IntializeForm = True
         Catch ex As Exception
-
+            gf_IntializeForm = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -409,12 +411,20 @@ Public Class clsNotesVariancePostOmissionErrorTrack
                     If .Tables(0).Rows.Count > 0 Then
                         If clsExtended.CheckFolderExists(sLocation) Then
                             gclsReport.gf_ExportExcel(rvReportview, lMainReportDataSet, lstrReportHeader, sDataSetName, sReportPath, sCompanyName, sReportName, sLocation, sFileName)
+                        Else
+                            Return False
                         End If
 
                         objApp = New Excel.ApplicationClass
                         ' The path built here must match the file gf_ExportExcel writes from
                         ' sLocation and sFileName with an .xls extension.
-                        objExcelWorkBook = objApp.Workbooks.Open(sLocation & "\" & sFileName & ".xls")
+                        Try
+                            objExcelWorkBook = objApp.Workbooks.Open(sLocation & "\" & sFileName & ".xls")
+                        Catch
+                            objApp.Quit()
+                            If System.Runtime.InteropServices.Marshal.IsComObject(objApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objApp)
+                            Throw
+                        End Try
                         objApp.Visible = False
 
                         Try
@@ -446,10 +456,12 @@ Public Class clsNotesVariancePostOmissionErrorTrack
                             Next
                         Catch IOEx As Exception
                             gf_KillExcelProcess(objApp, objExcelWorkBook)
+                            gclsError.gf_ErrorHandler(IOEx, True)
+                            Return False
                         End Try
 
                         Dim processId As IntPtr
-                        gf_SaveExcelFile(objApp, objExcelWorkSheet, objExcelWorkBook, sLocation, sFileName, processId)
+                        gf_LoadSegmentErrorReport = gf_SaveExcelFile(objApp, objExcelWorkSheet, objExcelWorkBook, sLocation, sFileName, processId)
                     Else
                         gclsError.gf_ErrorHandler(resourcesError.GetString("NoErrorFound"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
                     End If
@@ -468,6 +480,7 @@ Public Class clsNotesVariancePostOmissionErrorTrack
 
     Public Function gf_SaveExcelFile(ByRef objExcel As Excel.Application, ByRef objWorkSheet As Excel.Worksheet, ByRef objWorkBook As Excel.Workbook, ByRef sLocation As String, ByRef sFileName As String, ByRef processId As IntPtr) As Boolean
         Try
+            gf_SaveExcelFile = True
             objWorkSheet = objWorkBook.Sheets(1)
             objWorkSheet.Select()
             ' With alerts off, SaveAs replaces an existing file of the same name without asking.
