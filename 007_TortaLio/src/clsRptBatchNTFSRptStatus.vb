@@ -449,6 +449,7 @@ Public Class clsRptBatchNTFSRptStatus
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            Return (False)
         End Try
     End Function
 
@@ -768,10 +769,10 @@ Public Class clsRptBatchNTFSRptStatus
                 sFileName = "NTFS Reporting Status_" & FMergeBusiness.clsData.GroupName & "_" & FMergeBusiness.clsData.CurrentYear & "_" & SMonth
             Else
                 Dim p As String = sFileName
-                ' ".xlsx" is stripped before ".xls". The other order would leave a stray "x",
-                ' turning "report.xlsx" into "reportx".
-                p = System.Text.RegularExpressions.Regex.Replace(p, ".xlsx", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                p = System.Text.RegularExpressions.Regex.Replace(p, ".xls", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                ' ".xlsx" is stripped before ".xls", each pattern
+                ' only removing the extension at the end of the name.
+                p = System.Text.RegularExpressions.Regex.Replace(p, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                p = System.Text.RegularExpressions.Regex.Replace(p, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 sFileName = p
             End If
 
@@ -845,7 +846,7 @@ Public Class clsRptBatchNTFSRptStatus
             Dim p1 As New ProcessStartInfo()
             If iAnswer = MsgBoxResult.Yes Then
                 p1.UseShellExecute = True
-                p1.FileName = sLocation & "\" & sFileName & ".xls"
+                p1.FileName = sExportLocation & "\" & sFileName & ".xls"
                 System.Diagnostics.Process.Start(p1)
 
             End If
