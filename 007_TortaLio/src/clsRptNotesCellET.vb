@@ -136,6 +136,7 @@ Public Class clsRptNotesCellET
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
