@@ -189,6 +189,7 @@ Public Class clsRptNotesReportListingV2
             ' come back.
             ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, rptDataSet, rptTitle, strDataSetName, strReportDS, strHeaderPrinting, rptFilter))
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 End Class
