@@ -454,7 +454,7 @@ Public Class clsRpt_NotesReport
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub 'End gf_ProcessReportMutiplePeriod
 
