@@ -463,6 +463,7 @@ Public Class clsRpt_NotesReportV2
                 ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, objMutipleReport, strRptTitle, strRName, strRLayout, strEntityName, strFromDate))
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
         Exit Sub
     End Sub
