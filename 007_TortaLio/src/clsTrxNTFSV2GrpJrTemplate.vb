@@ -86,6 +86,7 @@ Public Class clsTrxNTFSV2GrpJrTemplate
             pclsTrxNTFSV2GrpJrEntry.gf_Initializeform(dgDetailEntry)
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
 
         End Try
 
@@ -171,7 +172,7 @@ Public Class clsTrxNTFSV2GrpJrTemplate
 
             ErrorProvider.Clear()
             gf_Validate = True
-            sValue = txtObj.Text
+            sValue = txtObj.Text.Trim
             sWhereClause = ""
             ' The value is placed inside a quoted SQL literal, so single quotes are doubled to
             ' keep the literal intact.
