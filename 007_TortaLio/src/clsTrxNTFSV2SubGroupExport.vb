@@ -234,8 +234,8 @@ Public Class clsTrxNTFSV2SubGroupExport
 
                             If dsNTFSCommentValidate.Tables.Count > 0 Then
                                 If dsNTFSCommentValidate.Tables(0).Rows.Count > 0 Then
-                                    iRowCommentOne = dsNTFSCommentValidate.Tables(0).Rows(0).Item("CommentOne")
-                                    iRowCommentTwo = dsNTFSCommentValidate.Tables(0).Rows(0).Item("CommentTwo")
+                                    iRowCommentOne = IIf(IsDBNull(dsNTFSCommentValidate.Tables(0).Rows(0).Item("CommentOne")), 0, dsNTFSCommentValidate.Tables(0).Rows(0).Item("CommentOne"))
+                                    iRowCommentTwo = IIf(IsDBNull(dsNTFSCommentValidate.Tables(0).Rows(0).Item("CommentTwo")), 0, dsNTFSCommentValidate.Tables(0).Rows(0).Item("CommentTwo"))
 
                                     If iRowCommentOne > 2500 Then
 
@@ -411,15 +411,20 @@ Public Class clsTrxNTFSV2SubGroupExport
             strTransactionType = "ABC"
             gf_ClearDatatable()
 
-            gf_InitializeExcel(chkAllTemplate, chkTemplatePlan, cboTemplate, cboPeriod, cboGroup, cboConversionRule)
+            If gf_InitializeExcel(chkAllTemplate, chkTemplatePlan, cboTemplate, cboPeriod, cboGroup, cboConversionRule) = False Then
+                ExcelApp.DisplayAlerts = False
+                gf_KillExcelProcess(ExcelApp, wb)
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             strFileName = txtFileName.Text.Trim
             If strFileName = "" Then
                 strFileName = "NTFS_SubGroup_Data_" & cboGroup.Text.Trim & "_" & CurrentYear & "_" & pclsCommonUseCode.gf_RetriveExportSelectedFiscalPeriod(cboPeriod)
             Else
                 sError = strFileName
-                sError = System.Text.RegularExpressions.Regex.Replace(sError, ".xlsx", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                sError = System.Text.RegularExpressions.Regex.Replace(sError, ".xls", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                sError = System.Text.RegularExpressions.Regex.Replace(sError, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                sError = System.Text.RegularExpressions.Regex.Replace(sError, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 strFileName = sError
             End If
 
@@ -646,6 +651,7 @@ Public Class clsTrxNTFSV2SubGroupExport
 
         Catch ex As Exception
             gf_InitializeExcel = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
