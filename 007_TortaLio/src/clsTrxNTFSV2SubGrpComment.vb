@@ -232,7 +232,7 @@ Public Class clsTrxNTFSV2SubGrpComment
             Dim prmEntityCode As SqlParameter = New SqlParameter("@EntityCode", SqlDbType.Int)
             Dim prmFin_Period_Code As SqlParameter = New SqlParameter("@Fin_Period_Code", SqlDbType.Int)
             Dim prmFin_Notes_Code As SqlParameter = New SqlParameter("@Fin_Notes_Code", SqlDbType.Int)
-            Dim prmFin_NotesV2_GrCommentCode As SqlParameter = New SqlParameter("@@Fin_NotesV2_GrCommentCode", SqlDbType.Int)
+            Dim prmFin_NotesV2_GrCommentCode As SqlParameter = New SqlParameter("@Fin_NotesV2_GrCommentCode", SqlDbType.Int)
 
             prmGroupCode.Value = GroupId
             prmEntityCode.Value = cboGroup.Text("Fin_Entity_Main_Code")
@@ -474,7 +474,10 @@ Public Class clsTrxNTFSV2SubGrpComment
                 ' The stored values are read before the update so the audit message can compare
                 ' them with the form. If no row comes back, the old values stay empty and each
                 ' comparison below reports a change.
-                gf_RetrieveRecord(sFinCode, sSubGroupCode, sSubGroup, sFin_Notes_CodeOld, sNotes_Main_CodeOld, sNotes_Main_Description, sFin_Period_CodeOld, sFiscalPeriodOld)
+                If gf_RetrieveRecord(sFinCode, sSubGroupCode, sSubGroup, sFin_Notes_CodeOld, sNotes_Main_CodeOld, sNotes_Main_Description, sFin_Period_CodeOld, sFiscalPeriodOld) = False Then
+                    gf_SaveRecord = False
+                    Exit Function
+                End If
 
                 If sFin_Period_CodeOld <> cboPeriod.Text("Fin_Period_Code") Then
                     ' The old fiscal period is shown beside the lookup's display text for the new
@@ -635,7 +638,10 @@ Public Class clsTrxNTFSV2SubGrpComment
                 End If
             End With
 
+            gf_RetrieveRecord = True
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_RetrieveRecord = False
         End Try
     End Function
     Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, ByRef sFinNote As String, ByRef bFromOther As Boolean, ByRef sFormName As String) As Boolean
@@ -670,7 +676,10 @@ Public Class clsTrxNTFSV2SubGrpComment
             ' first, and the delete runs only if that succeeds. When it is True, no audit entry is
             ' written and the overload taking True as its first argument is used.
             If bFromOther = False Then
-                gf_RetrieveRecord(sFinCode, sEntityCode, sGroup, sFin_Notes_Code, sNotes_Main_Code, sNotes_Main_Description, sFin_Period_Code, sFiscalPeriod)
+                If gf_RetrieveRecord(sFinCode, sEntityCode, sGroup, sFin_Notes_Code, sNotes_Main_Code, sNotes_Main_Description, sFin_Period_Code, sFiscalPeriod) = False Then
+                    gf_DeleteRecord = False
+                    Exit Function
+                End If
                 ' The audit year is taken from the period stored on the record being deleted.
                 Call gs_RetrieveFinancialYearNPeriod(sFin_Period_Code, sFin_Year_Code, sFiscalYear)
                 If gf_AuditTrialInsert(sFormName, "", "", "", sNotes_Main_Code, sNotes_Main_Description, "", sGroup, "", "", "", sFin_Year_Code, sFiscalYear, "", "Delete", False, "") = False Then
