@@ -195,6 +195,7 @@ Public Class clsWBatchNTFSTBData
             End With
             dgvSummary.RowHeadersVisible = False
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -353,6 +354,7 @@ Public Class clsWBatchNTFSTBData
             Return gf_Validate
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -492,6 +494,7 @@ Public Class clsWBatchNTFSTBData
                 Next
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -620,9 +623,10 @@ Public Class clsWBatchNTFSTBData
                                         End If
                                     End If
                                 End If
-                                ' A row is marked completed only if its status text is still
-                                ' exactly "Processing...". Any other text leaves the row yellow.
-                                If .Rows(intRowIndex).Cells("Status").Value = "Processing..." Then
+                                ' A row is marked completed only if its export succeeded and its
+                                ' status text is still exactly "Processing...". Otherwise the row
+                                ' is left yellow.
+                                If blnCreateExcel = True AndAlso .Rows(intRowIndex).Cells("Status").Value = "Processing..." Then
                                     .Rows(intRowIndex).Cells("Status").Value = "Completed.  Your file (" & sCompanyGroup & ") has been exported to " & strImportLocation
                                     .Rows(intRowIndex).Cells("Status").Style.BackColor = Color.LimeGreen
                                     .Rows(intRowIndex).Cells("Progress").Value = 100
@@ -695,7 +699,11 @@ Public Class clsWBatchNTFSTBData
             ' Order matters. The table is emptied and rebuilt, then filled for this entity, then
             ' rendered. Skipping the clear would carry the previous company's rows into this file.
             gf_ClearDatatable()
-            gf_InitializeExportDataTable(cboPeriod, sEntity, iPreviousOption, sExportOption, chkExcludeZeroAmtNotRE)
+            If gf_InitializeExportDataTable(cboPeriod, sEntity, iPreviousOption, sExportOption, chkExcludeZeroAmtNotRE) = False Then
+                gf_ExportCurrentPrevious = False
+                gf_KillExcelProcess(objExcel, objWb)
+                Exit Function
+            End If
             pclsWNTATemplateSetup.gf_ExecuteExcel(True, objRV, lDSExport, sSourceExportType, sSourceRptName, sSourceTitleName, sFileName, sSourceExportFile, sSubReport, sExportPath)
 
             '----------------[ Refill Column Name on Current Tab ]---------------
