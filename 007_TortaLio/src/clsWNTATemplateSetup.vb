@@ -233,6 +233,7 @@ Public Class clsWNTATemplateSetup
 
         Try
             fs.Write(bytes, 0, bytes.Length)
+            gf_ExecuteExcel = True
 
         Catch ex As Exception
             Return False
