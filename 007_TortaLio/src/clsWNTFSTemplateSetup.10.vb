@@ -38,6 +38,7 @@ Partial Public Class clsWNTFSTemplateSetup
                         " WHERE " & _
                         "Fin_Notes_Code = '" & Replace(sFin_Notes_Code, "'", "''") & "' AND " & _
                         "ParameterType = 'Notes_Row_Values2'"
+            dtblNotesCell.Rows.Clear()
             ' WITH (NOLOCK) reads without waiting on locks, so the result can include uncommitted
             ' rows.
             objDs = clsConnection.gf_NewExecuteDataset(sCriteria)
@@ -46,9 +47,6 @@ Partial Public Class clsWNTFSTemplateSetup
                     With .Tables(0)
                         If .Rows.Count > 0 Then
                             Dim drRowCell As DataRow
-                            ' The caller's table is cleared only once rows come back. An empty
-                            ' result leaves its earlier rows in place.
-                            dtblNotesCell.Rows.Clear()
                             For i As Integer = 0 To .Rows.Count - 1
                                 With .Rows(i)
                                     ' dtblNotesCell must already have all twelve columns named
@@ -73,8 +71,10 @@ Partial Public Class clsWNTFSTemplateSetup
                     End With
                 End If
             End With
+            Return True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            Return False
         End Try
     End Function
 End Class
