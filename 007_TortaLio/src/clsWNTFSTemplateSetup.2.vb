@@ -310,7 +310,7 @@ Partial Public Class clsWNTFSTemplateSetup : Inherits clsData
           If .Rows.Count > 0 Then
             For i = 0 To .Rows.Count - 1
 
-              If dgFormula.Rows.Count > 0 Then
+              If .Rows(i).RowState <> DataRowState.Deleted AndAlso dgFormula.Rows.Count > 0 Then
                 Dim iColIndex As Integer = 0
                 Dim iRowIndex As Integer = 0
                 For j As Integer = 0 To dgFormula.Columns.Count - 1
