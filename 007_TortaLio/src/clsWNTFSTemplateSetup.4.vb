@@ -165,6 +165,7 @@ Partial Public Class clsWNTFSTemplateSetup
 
         Catch ex As Exception
             ' Any exception makes the delete report False.
+            Call gf_RollbackTrans()
             gf_DeleteRecord = False
         Finally
 
