@@ -52,7 +52,7 @@ Partial Public Class clsWNTFSTemplateSetup
                             ' A row with no entry in dtblRowOption is not flagged; only an empty
                             ' RateOption is.
                             If dr.Length > 0 Then
-                                If dr(0)("RateOption") = "" Then ' check the rate option
+                                If IsDBStrNull(dr(0)("RateOption")) = "" Then ' check the rate option
                                     .Rows(intRow).Cells("No").ErrorText = resourcesError.GetString("InvRowRateOption")
                                     blnChk = False
                                 End If
