@@ -523,15 +523,12 @@ Partial Public Class clsWNTFSTemplateSetup
                    " WHERE Fin_Notes_Code = '" & Replace(sFin_Notes_Code, "'", "''") & "'"
             ' The first result is disposed before the variable is reused for the second query.
             dsDataset.Dispose()
+            dtblSubCategory.Rows.Clear()
             dsDataset = gf_ExecuteDataset(sSQL)
             With dsDataset
                 If .Tables.Count > 0 Then
                     dtblData = .Tables(0)
                     If dtblData.Rows.Count > 0 Then
-                        ' Cleared only when the query returns rows. If the note has no
-                        ' subcategories, the table keeps whatever rows it held before the
-                        ' call.
-                        dtblSubCategory.Rows.Clear()
                         Dim drowSubCategoryCode As DataRow
                         For xRow = 0 To dtblData.Rows.Count - 1
                             drowSubCategoryCode = dtblData.Rows(xRow)
@@ -550,8 +547,10 @@ Partial Public Class clsWNTFSTemplateSetup
                     dtblData = Nothing
                 End If
             End With
+            gf_RetrieveRecord = True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_RetrieveRecord = False
         End Try
     End Function
 #End Region
