@@ -27,6 +27,7 @@ Partial Public Class clsWNTFSTemplateSetup
                 "WHERE Fin_Notes_Code = '" & Replace(sFin_Notes_Code, "'", "''") & "'"
 
             ' Each query's result replaces the previous DataSet, which is disposed first.
+            dtblSubTranx.Rows.Clear()
             dsData.Dispose()
             dsData = clsConnection.gf_ExecuteDataset(sSQL)
 
@@ -34,9 +35,6 @@ Partial Public Class clsWNTFSTemplateSetup
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            ' The table is cleared only when the template has sub-transactions.
-                            ' With no rows returned, the earlier contents stay.
-                            dtblSubTranx.Rows.Clear()
 
                             For nRowIndex = 0 To .Rows.Count - 1
                                 With .Rows(nRowIndex)
@@ -90,6 +88,7 @@ Partial Public Class clsWNTFSTemplateSetup
                 End If
             End With
 
+            dtblRowOption.Rows.Clear()
             sSQL = "SELECT Fin_Notes_SubTranx_Code, Row_FontStyle, Row_StyleOption, Row_RateOption, RowVisibleOption, ApplicableToMainTranx " & _
                 "FROM M_NotesV2_Setup_SubTranx WITH (NOLOCK) " & _
                 "WHERE Fin_Notes_Code = '" & Replace(sFin_Notes_Code, "'", "''") & "'"
@@ -101,8 +100,6 @@ Partial Public Class clsWNTFSTemplateSetup
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            ' As with dtblSubTranx, the table is cleared only when rows come back.
-                            dtblRowOption.Rows.Clear()
 
                             For nRowIndex = 0 To .Rows.Count - 1
                                 With .Rows(nRowIndex)
@@ -414,8 +411,10 @@ Partial Public Class clsWNTFSTemplateSetup
                 End If
             End With
 
+            gf_RetrieveRecord = True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            gf_RetrieveRecord = False
         End Try
 
     End Function
