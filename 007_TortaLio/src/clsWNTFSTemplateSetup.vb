@@ -215,6 +215,7 @@ Partial Public Class clsWNTFSTemplateSetup
 
 
         Catch ex
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
 
@@ -503,6 +504,7 @@ Partial Public Class clsWNTFSTemplateSetup
 
         Catch ex
             'Error
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
 
@@ -634,6 +636,7 @@ Partial Public Class clsWNTFSTemplateSetup
 
         Catch ex
             'Error
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
 
