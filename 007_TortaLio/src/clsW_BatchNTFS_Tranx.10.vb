@@ -141,7 +141,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
 
                         ' The text for Comment II sits in the row just below its label. If the
                         ' label is the last row, this lookup throws and the Catch reports it with
-                        ' the file-open message.
+                        ' the exception message.
                         If IsDBStrNull(dtblSource.Rows(lngTranxIndex + 1).Item(0)).Length > 1000 Then
                             pclsMAutomationNTFSTemplateSetup.ps_ImportNTFSExcelValidation(dtblErrorRef, "", "", sWorksheetName, 13, "Invalid data for comment II " & vbCrLf & "You are not allowed to define comment two with length more than 1000 characters on """ & sWorksheetName & """ worksheet")
                             blnCallSaveFunction = False
@@ -154,7 +154,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
                         ' Expected layout: "Comment I" at T-3, its text at T-2, one row at T-1,
                         ' "Comment II" at T and its text at T+1. A "Comment II" in row 1 or 2
                         ' makes this index negative, which throws.
-                        If dtblSource.Rows(lngTranxIndex - 3).Item(0) <> "Comment I" Then
+                        If IsDBStrNull(dtblSource.Rows(lngTranxIndex - 3).Item(0)) <> "Comment I" Then
                             dgvDetail.Rows(iRow).Cells("Status").Value = FMergeBusiness.clsError.resourcesError.GetString("InvalidIncorrectFile")
                             dgvDetail.Rows(iRow).Cells("Status").Style.BackColor = Color.LightGoldenrodYellow
                             blnIncorrectFile = True
@@ -271,7 +271,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
 
                         ' This uses the same five-row layout as the main sheet, with "Comment I"
                         ' three rows above the last "Comment II".
-                        If dtblSource.Rows(dblTranxFinale - 3).Item(0) <> "Comment I" Then
+                        If IsDBStrNull(dtblSource.Rows(dblTranxFinale - 3).Item(0)) <> "Comment I" Then
                             dgvDetail.Rows(iRow).Cells("Status").Value = FMergeBusiness.clsError.resourcesError.GetString("InvalidIncorrectFile")
                             dgvDetail.Rows(iRow).Cells("Status").Style.BackColor = Color.LightGoldenrodYellow
                             blnCallSaveFunction = False
@@ -313,9 +313,10 @@ Partial Public Class clsW_BatchNTFS_Tranx
             gf_ExcelConnection = blnStatus
 
         Catch ex As Exception
-            ' Every exception, including index errors from a malformed layout, is shown as the
-            ' file-open message. blnCallSaveFunction is not changed here.
-            dgvDetail.Rows(iRow).Cells("Status").Value = "Error - File is opened. Please close it."
+            ' Every exception, including index errors from a malformed layout, is shown with its
+            ' own message. blnCallSaveFunction is cleared here.
+            dgvDetail.Rows(iRow).Cells("Status").Value = "Error - " & ex.Message
+            blnCallSaveFunction = False
             dgvDetail.Rows(iRow).Cells("Status").Style.BackColor = Color.LightGoldenrodYellow
             gf_ExcelConnection = False
         End Try
