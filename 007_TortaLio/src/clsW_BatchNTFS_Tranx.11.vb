@@ -346,9 +346,9 @@ Partial Public Class clsW_BatchNTFS_Tranx
                                 End If
                             Next
 
-                            ' Rate rows are read from row 6 up to iDataRowCheckIndex, in the same
+                            ' Rate rows are read from row 6 up to iRateRowCheckIndex, in the same
                             ' way as the data worksheet rows.
-                            For iRunningNo = 6 To iDataRowCheckIndex
+                            For iRunningNo = 6 To iRateRowCheckIndex
                                 If Trim(clsExtended.IsDBStrNull(.Rows(iRunningNo).Item(0))) <> "" Then
                                     Dim blnValidatedRateTranx As Boolean = True
                                     Dim strRateSubTranxDesc As String = ""
@@ -553,9 +553,11 @@ Partial Public Class clsW_BatchNTFS_Tranx
             ' gf_ValidatedImportDataRateExcel even when every zero check here passed.
             If blnValidatedData = True Then
                 If blnCallSaveFunction = True Then
-                    Call gf_ImportTemp(dClosingRate, dAverageRate, dPreviousClosingRate, dsExcelImport, dsRateWorksheet, dsData, iFinNote, _
+                    If gf_ImportTemp(dClosingRate, dAverageRate, dPreviousClosingRate, dsExcelImport, dsRateWorksheet, dsData, iFinNote, _
                                        cboPeriod, sEntity, dtblNTFSDataSubCat, dtblNTFSDataSubTranx, dtblNTFSRateSubCat, dtblNTFSRateSubTranx, _
-                                       sCommentOne, sCommentTwo)
+                                       sCommentOne, sCommentTwo) = False Then
+                        Return False
+                    End If
 
                     'Inserting into Audit
                     sFromPeriodCode = ""
@@ -579,9 +581,10 @@ Partial Public Class clsW_BatchNTFS_Tranx
         Catch Excep As Exception
             'If error found, exit from program
             gclsError.gf_ErrorHandler(Excep, False)
+            blnValidatedData = False
         End Try
-        ' This line is reached only after the Catch. It returns blnValidatedData as it was last
-        ' set before the exception.
+        ' This line is reached only after the Catch. It returns False, because the Catch sets
+        ' blnValidatedData to False.
         Return blnValidatedData
     End Function
 
