@@ -273,12 +273,13 @@ Partial Public Class clsW_BatchNTFS_Tranx
 			' This runs once after all rows, even when the dataset held no tables or rows.
 			clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, "Finproc_Trx_NotesV2_Import_DetailInsert", New System.Data.SqlClient.SqlParameter() {paramGroupCode, paramEntityCode, paramFin_Notes_Code, paramFin_Period_Code, paramCommentOne, paramCommentTwo, paramLoginID})
 			
-			' True is returned only when every step completed. Any exception falls into the empty
-			' Catch, and the function returns False.
+			' True is returned only when every step completed. Any exception is passed to the error
+			' handler, and the function returns False.
 			Return True
 			
 		Catch ex As Exception
-			
+			gclsError.gf_ErrorHandler(ex, False)
+			Return False
 		End Try
 	End Function
 	
