@@ -165,12 +165,12 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
     ''' </summary>
     Private Function gf_ExportErrorWorkSheet(ByRef strLocation As String, ByRef bWorkBookLock As Boolean, ByRef sPassword As String, ByRef tblErrorLog As DataTable, ByRef sErrorWsName As String) As Boolean
 
+        Dim xlApp As Excel.Application = Nothing
+        Dim xlWorkBook As Excel.Workbook = Nothing
         Try
             Dim nCol As Integer
             Dim strCellColumn As Integer
-            Dim xlApp As Excel.Application
             Dim xlWorkSheet As Excel.Worksheet  'add new worksheet name
-            Dim xlWorkBook As Excel.Workbook
             xlApp = New Excel.Application
             xlApp.IgnoreRemoteRequests = True
 
@@ -276,9 +276,15 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
             xlApp.DisplayAlerts = True
 
             clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
+            gf_ExportErrorWorkSheet = True
 
         Catch ex As Exception
-
+            Try
+                If xlApp IsNot Nothing Then clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
+            Catch
+            End Try
+            Call gclsError.gf_ErrorHandler(ex, False)
+            gf_ExportErrorWorkSheet = False
         End Try
 
     End Function
@@ -322,6 +328,7 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
             End If
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, False)
         End Try
 
     End Function
