@@ -77,7 +77,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
                 fileFiles = dirFolder.GetFiles("*.xls")
 
                 For Each fi In fileFiles
-                    If fi.Extension = ".xls" Then
+                    If String.Equals(fi.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
                         sFileName = fi.Name
                         sExtName = fi.Extension
                         sFileNameNoExt = fi.Name
@@ -175,7 +175,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
                                 ' Only the first matching file is used, and .xls files were listed
                                 ' before .xlsx ones. Both sides are lower-cased, so case does not
                                 ' affect the match.
-                                drSearch = dtList.Select("FileNameNoExtWithSpace LIKE '% " & sEntity & " %' OR FileNameNoExtWithSpace = ' " & sEntity & " ' OR FileNameNoExtWithSpace LIKE '% " & sEntity & " '")
+                                drSearch = dtList.Select("FileNameNoExtWithSpace LIKE '% " & EscapeLikeValue(sEntity) & " %' OR FileNameNoExtWithSpace = ' " & sEntity.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & EscapeLikeValue(sEntity) & " '")
                                 If drSearch.Length > 0 Then
                                     .Rows(i).Cells("FileName").Value = drSearch(0).Item("FileName")
                                     .Rows(i).Cells("Select").Value = True
@@ -206,7 +206,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
                                     sEntity = sEntity.ToLower
 
                                     Dim drSearch() As DataRow
-                                    drSearch = dtList.Select("FileNameNoExtWithSpace LIKE '% " & sEntity & " %' OR FileNameNoExtWithSpace = ' " & sEntity & " ' OR FileNameNoExtWithSpace LIKE '% " & sEntity & " '")
+                                    drSearch = dtList.Select("FileNameNoExtWithSpace LIKE '% " & EscapeLikeValue(sEntity) & " %' OR FileNameNoExtWithSpace = ' " & sEntity.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & EscapeLikeValue(sEntity) & " '")
                                     If drSearch.Length > 0 Then
                                         .Rows(i).Cells("FileName").Value = drSearch(0).Item("FileName")
                                         iCount_Match = iCount_Match + 1
@@ -235,5 +235,20 @@ Partial Public Class clsW_BatchNTFS_Tranx
         Catch ex As Exception
         End Try
     End Sub
+
+    Private Shared Function EscapeLikeValue(ByVal s As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each c As Char In s
+            Select Case c
+                Case "["c, "]"c, "*"c, "%"c
+                    sb.Append("[").Append(c).Append("]")
+                Case "'"c
+                    sb.Append("''")
+                Case Else
+                    sb.Append(c)
+            End Select
+        Next
+        Return sb.ToString()
+    End Function
 
 End Class
