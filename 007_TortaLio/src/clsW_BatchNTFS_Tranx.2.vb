@@ -366,6 +366,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            Return False
         End Try
 
     End Function
@@ -619,6 +620,8 @@ Partial Public Class clsW_BatchNTFS_Tranx
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 #End Region
