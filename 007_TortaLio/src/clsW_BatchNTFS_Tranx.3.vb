@@ -213,6 +213,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
                                 ' generate sheet with template to exist excel file or create new file
                                 If bTemplateResult = True Then
 
+                                    iRowProgress = 0
                                     For i As Integer = 0 To dsExportExcelTemplate.Tables(0).Rows.Count - 1
                                         sErrMsg = ""
 
@@ -251,6 +252,8 @@ Partial Public Class clsW_BatchNTFS_Tranx
                                                 ' prevent file crashed with the deleted or modified first working sheet
                                                 approt.DisplayAlerts = False
                                                 gf_KillExcelProcess(approt, wbpp)
+
+                                                bMsgCheck = False
 
                                                 Exit For
 
@@ -482,6 +485,8 @@ Partial Public Class clsW_BatchNTFS_Tranx
 
                 End If
 
+                gf_ExportToExcel = True
+
 EndLoop:
 
             End With
@@ -497,9 +502,9 @@ EndLoop:
             ' exceptions end the batch without a row message.
             If sErrorType <> "" Then
 
-                ' Chr(64 + column) turns columns 1 to 26 into the letters A to Z, so column 3 and
-                ' row 10 read "C10". Only that range gives a letter.
-                sErrMsg = "Error occur in " & sErrorType & " setting cell " & Chr(64 + iErrorCol) & iErrorRow & " of " & sCurrentWorksheetName & _
+                ' The column number is turned into its letter name, so column 3 and row 10 read
+                ' "C10" and column 27 reads "AA".
+                sErrMsg = "Error occur in " & sErrorType & " setting cell " & lf_ColumnLetter(iErrorCol) & iErrorRow & " of " & sCurrentWorksheetName & _
                            " worksheet, please go to Notes To Financial Statement Template for checking"
 
                 pclsW_BatchNotesToAccount.gf_ExcelTemplateValidate(dgvDetail, iRowIndex, 6, sErrMsg)
@@ -511,6 +516,15 @@ CleanQuit:
     End Function
 
 #End Region
+
+    Private Function lf_ColumnLetter(ByVal iCol As Integer) As String
+        Dim sName As String = ""
+        Do While iCol > 0
+            sName = Chr(65 + (iCol - 1) Mod 26) & sName
+            iCol = (iCol - 1) \ 26
+        Loop
+        Return sName
+    End Function
 
 #Region "gf_SetYTDParameter"
 
