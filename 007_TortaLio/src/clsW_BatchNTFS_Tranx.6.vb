@@ -62,10 +62,10 @@ Partial Public Class clsW_BatchNTFS_Tranx
                         xlWorkSheet.Range("C2:C" & iRowCount & "").Formula = "=IF(ISERROR(VLOOKUP($A2,Current!$A$2:$D$" & iRowCount & ",3,FALSE)-" & _
                                                                              "VLOOKUP($A2,Current!$A$2:$D$" & iRowCount & ",4,FALSE)),0," & _
                                                                              "VLOOKUP($A2,Current!$A$2:$D$" & iRowCount & ",3,FALSE)-VLOOKUP($A2,Current!$A$2:$D$" & iRowCount & ",4,FALSE))"
-                        xlWorkSheet.Range("D2:D" & iRowCount & "").Formula = "=IF(ISERROR(VLOOKUP($A2," & sString & "!$A$2:$D$" & iRowCount & ",3,FALSE)-" & _
-                                                                             "VLOOKUP($A2," & sString & "!$A$2:$D$" & iRowCount & ",4,FALSE)),0," & _
-                                                                             "VLOOKUP($A2," & sString & "!$A$2:$D$" & iRowCount & ",3,FALSE)-" & _
-                                                                             "VLOOKUP($A2," & sString & "!$A$2:$D$" & iRowCount & ",4,FALSE))"
+                        xlWorkSheet.Range("D2:D" & iRowCount & "").Formula = "=IF(ISERROR(VLOOKUP($A2,'" & sString & "'!$A$2:$D$" & iRowCount & ",3,FALSE)-" & _
+                                                                             "VLOOKUP($A2,'" & sString & "'!$A$2:$D$" & iRowCount & ",4,FALSE)),0," & _
+                                                                             "VLOOKUP($A2,'" & sString & "'!$A$2:$D$" & iRowCount & ",3,FALSE)-" & _
+                                                                             "VLOOKUP($A2,'" & sString & "'!$A$2:$D$" & iRowCount & ",4,FALSE))"
                     End If
 
                 End If
