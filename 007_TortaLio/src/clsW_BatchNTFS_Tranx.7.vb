@@ -267,12 +267,11 @@ Partial Public Class clsW_BatchNTFS_Tranx
 
                     ' code for bold/italics
                     If dtExportDetail.Rows(i)("Row_Values") <> "Forex" And dtExportDetail.Rows(i)("Row_Values") <> "Forex2" And dtExportDetail.Rows(i)("Row_Values") <> "Text" And dtExportDetail.Rows(i)("Row_Values") <> "HiddenText" Then
-                        ' Bold and italic are applied to row 1 of the row's column, not to the
-                        ' data cell itself.
+                        ' Bold and italic are applied to the data cell itself.
                         If dtExportDetail.Rows(i)("Row_FontStyle") = "Bold" Then
-                            xlWorkSheet.Range(dtExportDetail.Rows(i)("Column_Code") & 1).Font.Bold = True
+                            xlWorkSheet.Range(dtExportDetail.Rows(i)("Column_Code") & dtExportDetail.Rows(i)("Row_Code")).Font.Bold = True
                         ElseIf dtExportDetail.Rows(i)("Row_FontStyle") = "Italic" Then
-                            xlWorkSheet.Range(dtExportDetail.Rows(i)("Column_Code") & 1).Font.Italic = True
+                            xlWorkSheet.Range(dtExportDetail.Rows(i)("Column_Code") & dtExportDetail.Rows(i)("Row_Code")).Font.Italic = True
                         End If
                     End If
                 Next i
