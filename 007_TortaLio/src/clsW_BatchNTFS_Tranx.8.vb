@@ -30,17 +30,18 @@ Partial Public Class clsW_BatchNTFS_Tranx
             If .Tables.Count > 0 Then
                 With .Tables(0)
 
-                    ' An empty table makes Compute return DBNull, which Convert.ToInt32 rejects
-                    ' with an exception.
-                    Dim lMaxRowCode As Integer = Convert.ToInt32(.Compute("MAX(Row_Code)", String.Empty))
+                    ' An empty table makes Compute return DBNull, so no maximum is taken and no
+                    ' row height is set.
+                    Dim oMaxRowCode As Object = .Compute("MAX(Row_Code)", String.Empty)
+                    Dim lMaxRowCode As Integer = If(IsDBNull(oMaxRowCode), 0, Convert.ToInt32(oMaxRowCode))
 
                     ' Rows 3 and 6 past the highest Row_Code get a height of 70 only when their
                     ' column A is empty, e.g. a maximum of 20 affects rows 23 and 26.
-                    If IsDBStrNull(xlWorkSheet.Cells(lMaxRowCode + 3, 1)) = "" Then
+                    If .Rows.Count > 0 AndAlso IsDBStrNull(xlWorkSheet.Cells(lMaxRowCode + 3, 1)) = "" Then
                         xlWorkSheet.Cells(lMaxRowCode + 3, 1).RowHeight = 70
                     End If
 
-                    If IsDBStrNull(xlWorkSheet.Cells(lMaxRowCode + 6, 1)) = "" Then
+                    If .Rows.Count > 0 AndAlso IsDBStrNull(xlWorkSheet.Cells(lMaxRowCode + 6, 1)) = "" Then
                         xlWorkSheet.Cells(lMaxRowCode + 6, 1).RowHeight = 70
                     End If
 
@@ -90,6 +91,8 @@ Partial Public Class clsW_BatchNTFS_Tranx
         If chkHideExRateSheet.Checked = True Then
             xlWorkSheet.Visible = xlSheetHidden
         End If
+
+        gf_ExportRateWorkSheet = True
 
     End Function
 
