@@ -52,6 +52,7 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
             Dim ErrorMsg As String
             Dim strPassword As String
             Dim lblnBoolean As Boolean
+            Dim blnTransOpen As Boolean
 
             ErrorMsg = ""
             strNotesTemplate = ""
@@ -112,6 +113,8 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
                             ' The transaction is begun before the file is checked. Commit or
                             ' rollback is decided per file further down.
                             gf_BeginTrans()
+                            blnTransOpen = True
+                            exlApp = Nothing
                             intErrorCount = 0
                             blnChkImport = True
                             blnImportGridView = True
@@ -172,6 +175,10 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
                                     exlWorkBook = exlApp.Workbooks.Open(strImportLocation & "\" & strSourceFileName)
 
                                 Catch ex As Exception
+                                    If exlApp IsNot Nothing Then
+                                        exlApp.Quit()
+                                        exlApp = Nothing
+                                    End If
                                     ErrorMsg = "Error - File is open. Please close it."
                                     pclsW_BatchNotesToAccount.gf_ExcelTemplateValidate(dgvDetail, i, 6, ErrorMsg)
                                     blnChkImport = False
@@ -233,6 +240,8 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
                                             End If
                                         Catch excepti As Exception
                                             gf_KillExcelProcess(exlApp, exlWorkBook)
+                                            exlApp = Nothing
+                                            Throw
                                         End Try
                                     End If
                                 Next
@@ -244,6 +253,7 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
                                 ' and everything after this point works from the sheet names
                                 ' captured in liWorksheet.
                                 gf_KillExcelProcess(exlApp, exlWorkBook)
+                                exlApp = Nothing
 
                                 dgvDetail.Rows(i).Cells("Status").Value = "Processing..."
                                 dgvDetail.Rows(i).Cells("Progress").Value += 25
@@ -386,6 +396,7 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
                                     End If
 
                                 End If
+                                blnTransOpen = False
 
                                 'Export Error Worksheet
                                 If dtErrorHeader.Rows.Count > 0 Then
@@ -421,6 +432,9 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
                                     End If
                                 End If
 
+                            Else
+                                gf_RollbackTrans()
+                                blnTransOpen = False
                             End If
                             ' These collections are shared across rows and must be emptied
                             ' before the next file.
@@ -430,15 +444,30 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
                             dtErrorHeader.Rows.Clear()
                         End If
                     Catch ex As Exception
-                        ' Any exception for a row is shown with this fixed message, and the
-                        ' loop carries on with the next row.
-                        dgvDetail.Rows(i).Cells("Status").Value = "Importing worksheet is different from NTFS Template setup"
+                        ' Any exception for a row is shown with its message, the row's work is
+                        ' rolled back and Excel closed, and the loop carries on with the next row.
+                        If blnTransOpen Then
+                            gf_RollbackTrans()
+                            blnTransOpen = False
+                        End If
+                        If exlApp IsNot Nothing Then
+                            gf_KillExcelProcess(exlApp, exlWorkBook)
+                            exlApp = Nothing
+                        End If
+                        liWorksheet.Clear()
+                        listNotesCode.Clear()
+                        sheetIndex.Clear()
+                        dtErrorHeader.Rows.Clear()
+                        dgvDetail.Rows(i).Cells("Status").Value = "Error - " & ex.Message
                         dgvDetail.Rows(i).Cells("Status").Style.BackColor = Color.LightGoldenrodYellow
                     End Try
                 Next
 
             End If
+            gf_ImportFromExcel = True
         Catch ex As Exception
+            gf_ImportFromExcel = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
