@@ -62,6 +62,7 @@ Public Class clsW_BatchNotesToAccount
     Public Function gf_CheckWorksheetProtected(ByVal bProtected As Boolean, ByVal xlWorkSheet As Microsoft.Office.Interop.Excel.Worksheet, _
                                              ByVal sPassword As String, ByVal xlWorkBook As Microsoft.Office.Interop.Excel.Workbook) As Boolean
         Try
+            gf_CheckWorksheetProtected = True
 
             If bProtected = True Then
                 If xlWorkBook Is Nothing Then
@@ -71,7 +72,8 @@ Public Class clsW_BatchNotesToAccount
                 End If
             End If
         Catch ex As Exception
-
+            gf_CheckWorksheetProtected = False
+            Call gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
     ''' <summary>
