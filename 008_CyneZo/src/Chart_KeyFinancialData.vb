@@ -84,6 +84,7 @@ Public Class Chart_KeyFinancialData
                 Me.Chart1.Export(ChartFX.WinForms.FileFormat.Bitmap, dlg.FileName)
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -165,7 +166,6 @@ Public Class Chart_KeyFinancialData
                     ' Order matters. The drill-down type must be read before the parameters are
                     ' worked out, and the snapshot must be taken before the chart is rebound.
                     pf_TransactionType()
-                    PushChart()
                     ps_RetrievePreviousChartDataAndAssignVariable(e)
                     ps_GenerateDrillDownChart()
                 End If
@@ -355,7 +355,7 @@ Public Class Chart_KeyFinancialData
                     If pblnTransactionDetails = True And pblnDetailGroup = False And pblnDetailAcc = False Then
                         ps_RetrievePreviousEntityGroupCodeSameReportType(e, pblnIsPieChartType)
                         blnSQLParamIsDetailEntityLevel = pblnTransactionDetails
-                        blnSQLParamIsDetailGrouping = pblnIsSubGroup
+                        blnSQLParamIsDetailGrouping = pblnDetailGroup
                         blnSQLParamIsDetailAcc = pblnDetailAcc
                         sSQLParamRangeDesc = pstrRangeDesc
                     End If
@@ -421,7 +421,7 @@ Public Class Chart_KeyFinancialData
                     If pblnTransactionDetails = True And pblnDetailGroup = False And pblnDetailAcc = False Then
                         ps_RetrievePreviousEntityGroupCodeSameReportType(e, pblnIsPieChartType)
                         blnSQLParamIsDetailEntityLevel = pblnTransactionDetails
-                        blnSQLParamIsDetailGrouping = pblnIsSubGroup
+                        blnSQLParamIsDetailGrouping = pblnDetailGroup
                         blnSQLParamIsDetailAcc = pblnDetailAcc
                         sSQLParamRangeDesc = pstrRangeDesc
                     End If
@@ -582,6 +582,7 @@ Public Class Chart_KeyFinancialData
                     Next
                 End With
 
+                PushChart()
                 Me.lChartDS.Tables.Add(pdtTable)
 
                 ' The pushes happen only after a non-empty result, so the stacks and the tables in
