@@ -46,6 +46,9 @@ Public Class M_BI_ReportingGroup
             End If
 
         Catch ex As Exception
+            If Not clsData.gf_ValidateAllowViewForm("BISetup", clsData.UserGroupId, False) Then
+                Me.Close()
+            End If
         End Try
     End Sub
 
@@ -130,7 +133,6 @@ Public Class M_BI_ReportingGroup
         If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
         End If
-        mblnDirty = clsData.Modified.NoAction
         iClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click
@@ -177,7 +179,7 @@ Public Class M_BI_ReportingGroup
         End With
     End Sub
 
-    Private Sub DataTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtReportingGroupCode.TextChanged, txtDescription.TextChanged
+    Private Sub DataTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtReportingGroupCode.TextChanged, txtDescription.TextChanged, txtShortName.TextChanged
         mblnDirty = clsData.Modified.Dirty
         ErrorProvider.Clear()
     End Sub
