@@ -194,7 +194,7 @@ Public Class Rpt_KeyFinancialData
                     lForm._StackDetailEntityLevel.Push(False)
                     lForm._StackDetailGrouping.Push(False)
                     lForm._StackDetailAcc.Push(False)
-                    lForm._StackIsSubGroup.Push(False)
+                    lForm._StackIsSubGroup.Push(IsSubGroup)
                     lForm._StackRangeDesc.Push("")
 
                     lForm.Text = strReportTitle
