@@ -52,8 +52,8 @@ Public Class Rpt_KeyFinancialData_BS
                         .gf_ProcessReportMutiplePeriod(New DralanorReport.Rpt_Container, cboFromPeriod, cboGroup, cboEntity, chkRemoveZero, chkShowDetail, cboLevel, intCriteriaValidation, Nothing, False)
                     End If
 
-                    ' Stops the loading indicator only on the validated path, after the report
-                    ' call returns.
+                    ' Stops the loading indicator after the report call returns; the error
+                    ' handler stops it when a report call throws.
                     SplashFrom.LoadingCircle1.Active = False
 
                 End If
@@ -65,6 +65,8 @@ Public Class Rpt_KeyFinancialData_BS
 
         Catch ex As Exception
             Cursor = Cursors.Default
+            If thrBackgroundProcessBar.ThreadState <> ThreadState.Unstarted Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -110,7 +112,8 @@ Public Class Rpt_KeyFinancialData_BS
             gf_initializeCheckBox(chkSaveUponClosing)
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Close()
         End Try
 
     End Sub
