@@ -33,6 +33,10 @@ Public Class Rpt_KeyFinancialData_ErrorTrackReconciliation
 
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            If (thrGenerateReport.ThreadState And Threading.ThreadState.Unstarted) = 0 Then
+                GlobalModule.SplashFrom.LoadingCircle1.Active = False
+            End If
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub Close_Click() Handles tlbBsForm.ToolBarbtnClose_Click
@@ -68,13 +72,13 @@ Public Class Rpt_KeyFinancialData_ErrorTrackReconciliation
             '---Retrieving PreviousFormSetting---
             Call clsRptFormSetting.FormLoad_PreviousFormSetting(Me, Me.Name, False)
 
+        Catch ex As Exception
+
+        Finally
             ' The access check runs last in Load, and a refused group closes the form before it is
             ' shown.
             Dim ysAllowViewForm As Boolean = clsData.gf_ValidateAllowViewForm("KeyFinanceRpt", clsData.UserGroupId, True)
             If ysAllowViewForm = False Then Me.Close()
-
-        Catch ex As Exception
-
         End Try
     End Sub
 
