@@ -61,15 +61,19 @@ Public Class Rpt_KeyFinancialData_IS
                         End If
                     End If
                     Me.Cursor = Cursors.Default
-                    ' The loading indicator is stopped only on the success path. DoEvents lets the
-                    ' form repaint before the handler returns.
+                    ' The loading indicator is stopped here on the success path, and by the Catch
+                    ' when a report call throws. DoEvents lets the form repaint before the handler
+                    ' returns.
                     SplashFrom.LoadingCircle1.Active = False
                     System.Windows.Forms.Application.DoEvents()
                 End If
             End With
         Catch ex As Exception
             Me.Cursor = Cursors.Default
-
+            If (myThread.ThreadState And Threading.ThreadState.Unstarted) = 0 Then
+                SplashFrom.LoadingCircle1.Active = False
+            End If
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub Close_Click() Handles tlbBsForm.ToolBarbtnClose_Click
@@ -116,7 +120,7 @@ Public Class Rpt_KeyFinancialData_IS
 
             clsRptFormSetting.gf_initializeCheckBox(chkSaveUponClosing)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
