@@ -37,8 +37,8 @@ Public Class Rpt_KeyFinancialData_RptGrp_OmittedErrorTrack
 
                     'Process Report
                     .gf_ProcessReport(New MelbeTor.Rpt_Container, cboFromPeriod, cboGroup, cboKeyFinancialDataSetup, chkSelectAll)
-                    ' Reached only when the report returns normally; the catch below resets the
-                    ' cursor and nothing else.
+                    ' Reached only when the report returns normally; the catch below also stops the
+                    ' loading indicator and shows the error.
                     SplashFrom.LoadingCircle1.Active = False
                 End If
             End With
@@ -47,6 +47,10 @@ Public Class Rpt_KeyFinancialData_RptGrp_OmittedErrorTrack
             Application.DoEvents()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            If (oThread.ThreadState And Threading.ThreadState.Unstarted) = 0 Then
+                SplashFrom.LoadingCircle1.Active = False
+            End If
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -101,6 +105,9 @@ Public Class Rpt_KeyFinancialData_RptGrp_OmittedErrorTrack
             If IsAccess = False Then Close()
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            IsAccess = clsData.gf_ValidateAllowViewForm("KeyFinanceRpt", clsData.UserGroupId, True)
+            If IsAccess = False Then Close()
         End Try
     End Sub
 
