@@ -44,7 +44,7 @@ Public Class Trx_KeyFinancial_JEGroupRpt_Exclude
     ''' <summary>
     ''' Sets up the summary and detail controls with the flags still True, so handlers raised during
     ''' setup do nothing. The form closes if the user group may not view it. Any exception is
-    ''' swallowed.
+    ''' reported and the form closes.
     ''' </summary>
     Private Sub Trx_KeyFinancial_JEGroupRpt_Exclude_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
@@ -75,7 +75,8 @@ Public Class Trx_KeyFinancial_JEGroupRpt_Exclude
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
+            Me.Close()
         End Try
     End Sub
 
@@ -154,6 +155,8 @@ Public Class Trx_KeyFinancial_JEGroupRpt_Exclude
                                     ' on the previous period and the form stays dirty.
                                     cboPeriod.ReturnID(sNewFinPeriodCode, "Fin_Period_Code")
                                     bIsSaved = True
+                                Else
+                                    bIsSaved = False
                                 End If
                             Else
                                 cboPeriod.ReturnID(sFinSavePeriodCode, "Fin_Period_Code")
@@ -342,9 +345,10 @@ Public Class Trx_KeyFinancial_JEGroupRpt_Exclude
                 'Validate to save
                 If .gf_Validate(ErrorProvider, cboPeriod, dgListing) Then
                     'Save  
-                    .gf_SaveRecord(cboPeriod, dgListing, Me.Name)
-                    mblnDirty = clsData.Modified.Saved
-                    Me.Close()
+                    If .gf_SaveRecord(cboPeriod, dgListing, Me.Name) Then
+                        mblnDirty = clsData.Modified.Saved
+                        Me.Close()
+                    End If
                 Else
                     TabJrReportingGrpSelection.SelectTab("TabpListing")
                 End If
