@@ -74,6 +74,7 @@ Public Class W_BatchKeyFinancialData
                 End If
             End With
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             Me.Cursor = Cursors.Default
@@ -241,15 +242,15 @@ Public Class W_BatchKeyFinancialData
             Dim sSQLSTMT As String = ""
             If pclsBatchKeyFinancialData.pgTransactionYearType = "Quarter" Then
                 ' In Quarter mode each quarter is represented by its highest period code, so
-                ' processing runs once per quarter rather than once per month. Only the other
-                ' query orders its rows, by StartDate.
+                ' processing runs once per quarter rather than once per month. The quarters are
+                ' ordered by period code, the other query's periods by StartDate.
                 sSQLSTMT = ";WITH #Quarter (Fin_Year_Code, FiscalYear, Fin_Quater_Code, Fin_Period_Code) AS     (         SELECT M_Year.Fin_Year_Code, FiscalYear, M_Period.Fin_Quater_Code, MAX(M_Period.Fin_Period_Code) AS MaxFinPeriodCode         FROM M_Year WITH (NOLOCK) INNER JOIN M_Period WITH (NOLOCK) ON              M_Year.Fin_Year_Code = M_Period.Fin_Year_Code         WHERE M_Period.GroupCode = '" & _
                            CStr(GroupId).Replace("'", "''") & _
                            "'         GROUP BY M_Year.Fin_Year_Code, FiscalYear, M_Period.Fin_Quater_Code      ) SELECT Fin_Period_Code FROM #Quarter WHERE FiscalYear = '" & _
                            sCurrentYear.Replace("'", "''") & _
                            "' AND       Fin_Period_Code <= '" & _
                            cboPeriod.Text("Fin_Period_Code").Replace("'", "''") & _
-                           "'"
+                           "' ORDER BY Fin_Period_Code"
             Else
                 sSQLSTMT = "SELECT Fin_Period_Code FROM M_Period A WITH (NOLOCK) INNER JOIN M_Year B WITH (NOLOCK) ON A.Fin_Year_Code = B.Fin_Year_Code WHERE A.GroupCode = '" & _
                            CStr(GroupId).Replace("'", "''") & _
@@ -318,6 +319,7 @@ Public Class W_BatchKeyFinancialData
             End With
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
 
@@ -340,6 +342,7 @@ Public Class W_BatchKeyFinancialData
             End With
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
 
