@@ -168,6 +168,7 @@ Public Class W_CopyJournalEntryData
             ' and the next visit tries again.
             blnSelectOptionChange = False
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
         End Try
     End Sub
 
@@ -247,7 +248,7 @@ Public Class W_CopyJournalEntryData
                                     pclsCommonUseCode.gf_WizardCopyConsoleJr_Generate_Journal_Current(dgResult, i, dgJournal)
 
                                     If ps_SaveKeyFinancialJrEntry(sJournalNo, sRemarks, sAcqJrnID, sAggregateCode, sConsuleNo) = False Then
-                                        WizardJournal.IsValidating = False
+                                        WizardProgress.IsValidating = False
                                         Cursor = System.Windows.Forms.Cursors.Default
                                         Application.DoEvents()
                                         SplashFrom.LoadingCircle1.Active = False
@@ -281,7 +282,7 @@ Public Class W_CopyJournalEntryData
                 End If
 
                 If ps_SaveKeyFinancialJrEntry(txtAggregateCode2.Text, txtRemarks.Text, sAcqJrnID, sAggregateCode, txtAggregateCode3.Text) = False Then
-                    WizardJournal.IsValidating = False
+                    WizardProgress.IsValidating = False
                     Cursor = System.Windows.Forms.Cursors.Default
                     Application.DoEvents()
                     SplashFrom.LoadingCircle1.Active = False
@@ -291,6 +292,9 @@ Public Class W_CopyJournalEntryData
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+            WizardProgress.IsValidating = False
+            Exit Sub
         Finally
             ' Runs on every path, including the Exit Sub exits above and any caught exception.
             Me.Cursor = System.Windows.Forms.Cursors.Default 'change the cursor
