@@ -208,7 +208,7 @@ Public Class clsBIReportingGroup
             Return gf_Validate
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
-            Return gf_Validate
+            Return False
         End Try
     End Function
 
@@ -277,7 +277,7 @@ Public Class clsBIReportingGroup
             End With
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
-            Return gf_Validate
+            Return False
         End Try
     End Function
 
@@ -389,6 +389,7 @@ Public Class clsBIReportingGroup
             End With
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
+            gf_SaveRecord = False
         End Try
     End Function
 
