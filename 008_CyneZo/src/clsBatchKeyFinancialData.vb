@@ -672,6 +672,7 @@ Public Class clsBatchKeyFinancialData
                                             "Process Data", _
                                             True) Then
                 gf_RollbackTrans()
+                gf_ProcessSaveData = False
                 Exit Function
             End If
 
