@@ -335,7 +335,8 @@ Public Class clsRptKeyFinancialData
                 'Period details
                 strQuerry = "SELECT * FROM M_Period WITH (NOLOCK)" & _
                             " WHERE GroupCode = @GroupCode" & _
-                            " AND Fin_Year_Code = @Fin_Year_Code"
+                            " AND Fin_Year_Code = @Fin_Year_Code" & _
+                            " ORDER BY StartDate, Fin_Period_Code"
                 Dim sqlprmYear As New SqlParameter("@Fin_Year_Code", SqlDbType.NVarChar)
                 sqlprmYear.Value = strYearCode
                 dsPeriod = gf_ExecuteQueryDataset(strQuerry, New SqlParameter("@GroupCode", clsData.GroupId), sqlprmYear)
