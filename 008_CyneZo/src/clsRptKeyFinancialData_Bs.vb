@@ -284,7 +284,7 @@ Public Class clsRptKeyFinancialData_Bs
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 #End Region
@@ -360,7 +360,7 @@ Public Class clsRptKeyFinancialData_Bs
                                                          strReportFormatName, sReportTitle, tmpstr))
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
 
@@ -438,7 +438,7 @@ Public Class clsRptKeyFinancialData_Bs
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
 
