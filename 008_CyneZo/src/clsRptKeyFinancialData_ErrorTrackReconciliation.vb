@@ -184,7 +184,7 @@ Public Class clsRptKeyFinancialData_ErrorTrackReconciliation
             End If
 
         Catch ex As Exception
-
+            GlobalModule.gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
