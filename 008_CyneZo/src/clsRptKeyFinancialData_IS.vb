@@ -15,8 +15,8 @@ Imports System.Text.RegularExpressions
 ''' <summary>
 ''' Builds the income-statement key financial data report. Each process method sets the titles,
 ''' fills the same core parameters from the selection controls, runs one stored procedure and shows
-''' the result. Their Catch blocks are empty, so any failure ends the run with no report and no
-''' message.
+''' the result. Their Catch blocks pass any failure to the error handler, so the run ends with no
+''' report.
 ''' </summary>
 Public Class clsRptKeyFinancialData_IS
     Inherits clsData
@@ -258,6 +258,7 @@ Public Class clsRptKeyFinancialData_IS
                 gclsReport.gf_ExecuteReport(True, rptViewer, objDS, strGroupName, Datasetname, sReportName, strTransactionType, strPeriod)
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -332,6 +333,7 @@ Public Class clsRptKeyFinancialData_IS
                 gclsReport.gf_ExecuteReport(True, rptViewer, objDS, strGroupName, Datasetname, sReportName, strTransactionType, strPeriod)
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -403,8 +405,8 @@ Public Class clsRptKeyFinancialData_IS
                                     " AND '" & objDS_Temp.Tables(0).Rows(0)("FiscalPeriod") & "'"
                     End If
                     ' The quarterly caption uses the end date of row 0, the latest period in the
-                    ' quarter. If the query returns no rows, Rows(0) throws and the empty Catch
-                    ' ends the run without showing a report.
+                    ' quarter. If the query returns no rows, Rows(0) throws and the Catch reports
+                    ' the error and ends the run without showing a report.
                     strPeriod = clsError.resourcesError.GetString("PLReportQuarterly") & " " & Format(CDate(objDS_Temp.Tables(0).Rows(0)("EndDate")), "dd MMM yyyy")
                     sqliReportType.Value = 1
                 End If
@@ -429,6 +431,7 @@ Public Class clsRptKeyFinancialData_IS
                 gclsReport.gf_ExecuteReport(True, rptViewer, objDS, strGroupName, Datasetname, sReportName, strTransactionType, strPeriod)
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -494,6 +497,7 @@ Public Class clsRptKeyFinancialData_IS
             'Hien thi bao cao'
             clsData.ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, objDS, strGroupName, Datasetname, sReportName, strTransactionType, strPeriod))
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
