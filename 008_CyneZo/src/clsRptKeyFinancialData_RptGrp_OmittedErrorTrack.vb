@@ -171,6 +171,7 @@ Public Class clsRptKeyFinancialData_RptGrp_OmittedErrorTrack
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
