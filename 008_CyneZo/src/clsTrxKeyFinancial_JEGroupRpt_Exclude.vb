@@ -336,7 +336,7 @@ Public Class clsTrxKeyFinancial_JEGroupRpt_Exclude : Inherits FMergeBusiness.cls
                 With dsCurrentYearPeriod
                     If .Tables.Count > 0 Then
                         With .Tables(0)
-                            If .Rows.Count > 0 Then
+                            If .Rows.Count > 0 AndAlso Not IsDBNull(.Rows(0).Item("Fin_Period_Code")) Then
                                 sFromPeriodCode = .Rows(0).Item("Fin_Period_Code")
 
                             End If
@@ -1063,7 +1063,7 @@ Public Class clsTrxKeyFinancial_JEGroupRpt_Exclude : Inherits FMergeBusiness.cls
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         Finally
 
         End Try
