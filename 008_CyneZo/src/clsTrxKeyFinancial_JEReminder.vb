@@ -75,14 +75,14 @@ Public Class clsTrxKeyFinancial_JEReminder
     End Function
 
     ''' <summary>
-    ''' Any exception from the period lookup or the label is swallowed without a message.
+    ''' Any exception from the period lookup or the label is reported through the error handler.
     ''' </summary>
     Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
         Try
             FMergeBusiness.clsExtended.gf_retrieveLookUpPeriod(cboPeriod)
             lblFromPeriod.Text = pgTransactionYearType
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -326,9 +326,10 @@ Public Class clsTrxKeyFinancial_JEReminder
             End With
             lodtsSegmentData = Nothing
 
+            Return True
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
