@@ -188,7 +188,7 @@ Public Class clsTrxKeyFinancial_JEntry
                 ' The Tag is the look-up key passed to AddLookupData. Columns 0 and 1 share one
                 ' key, and so do columns 5 and 6.
                 .Columns(0).Tag = "Fin_COA_Code"
-                .Columns(0).Width = Len(.Columns(0).HeaderText)
+                .Columns(0).Width = Len(.Columns(0).HeaderText) * 10
 
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn())
                 .Columns(1).HeaderText = "Description"
@@ -512,6 +512,7 @@ Public Class clsTrxKeyFinancial_JEntry
                         'Case original record
                         blnEnableControl = True
                         chkAutoReversal.Checked = False
+                        chkReclassType.Checked = False
 
                     End If ' if .Rows.count > 0
 
@@ -606,8 +607,8 @@ Public Class clsTrxKeyFinancial_JEntry
                                 rowDetails.Cells(0).Tag = .Item("Fin_COA_Code")
                                 rowDetails.Cells(1).Tag = .Item("Fin_COA_Code")
 
-                                rowDetails.Cells(2).Value = FormatNumber(.Item("Debit"), False)
-                                rowDetails.Cells(3).Value = FormatNumber(.Item("Credit"), False)
+                                rowDetails.Cells(2).Value = FormatNumber(.Item("Debit"), True)
+                                rowDetails.Cells(3).Value = FormatNumber(.Item("Credit"), True)
 
                                 rowDetails.Cells(4).Value = IsDBStrNull(.Item("Ind"))
                                 ' In columns 4 to 6 the Value is the description shown and the Tag
@@ -2312,8 +2313,9 @@ Public Class clsTrxKeyFinancial_JEntry
                     ' The reversal's own period is checked for a year lock before anything is
                     ' removed. Nothing is passed as the ErrorProvider, which works because the
                     ' auto-reversal path of gf_ValidateYLRecord never uses it.
-                    If Not gf_ValidateYLRecord(Nothing, sFinReverseCode, False, dtNextDate, True, sMsg) Then
+                    If Not gf_ValidateYLRecord(Nothing, sFinReverseCode, True, dtNextDate, True, sMsg) Then
                         gclsError.gf_ErrorHandler(sMsg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
+                        gf_RollbackTrans()
                         gf_DeleteRecord = False
                         Exit Function
                     End If
@@ -3468,8 +3470,8 @@ Public Class clsTrxKeyFinancial_JEntry
                                 rowDetails.Cells(0).Tag = .Item("Fin_COA_Code")
                                 rowDetails.Cells(1).Tag = .Item("Fin_COA_Code")
 
-                                rowDetails.Cells(2).Value = FormatNumber(.Item("Debit"), False)
-                                rowDetails.Cells(3).Value = FormatNumber(.Item("Credit"), False)
+                                rowDetails.Cells(2).Value = FormatNumber(.Item("Debit"), True)
+                                rowDetails.Cells(3).Value = FormatNumber(.Item("Credit"), True)
 
                                 'For industries
                                 rowDetails.Cells(4).Value = IsDBStrNull(.Item("Ind"))
