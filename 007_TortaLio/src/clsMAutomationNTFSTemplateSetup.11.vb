@@ -54,8 +54,8 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                                     ' code/name pairs equal the target pairs after trimming, error
                                     ' 18 is logged on every column A to H. The row is still
                                     ' checked further, so later errors are also reported.
-                                    If Trim(.Rows(iRow).Item("SubCatCode")) = Trim(.Rows(iRow).Item("SourceSubCatCode")) And Trim(.Rows(iRow).Item("SubCat")) = Trim(.Rows(iRow).Item("SourceSubCat")) And
-                                        Trim(.Rows(iRow).Item("SubTranxCode")) = Trim(.Rows(iRow).Item("SourceSubTranxCode")) And Trim(.Rows(iRow).Item("SubTranx")) = Trim(.Rows(iRow).Item("SourceSubTranx")) Then
+                                    If Trim(IsDBStrNull(.Rows(iRow).Item("SubCatCode"))) = Trim(IsDBStrNull(.Rows(iRow).Item("SourceSubCatCode"))) And Trim(IsDBStrNull(.Rows(iRow).Item("SubCat"))) = Trim(IsDBStrNull(.Rows(iRow).Item("SourceSubCat"))) And
+                                        Trim(IsDBStrNull(.Rows(iRow).Item("SubTranxCode"))) = Trim(IsDBStrNull(.Rows(iRow).Item("SourceSubTranxCode"))) And Trim(IsDBStrNull(.Rows(iRow).Item("SubTranx"))) = Trim(IsDBStrNull(.Rows(iRow).Item("SourceSubTranx"))) Then
 
                                         Call ps_ImportNTFSExcelValidation(tblErrorLog, "A", iRow + 1, sOriWsName, 18, "")
                                         Call ps_ImportNTFSExcelValidation(tblErrorLog, "B", iRow + 1, sOriWsName, 18, "")
@@ -72,14 +72,14 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                                 End If
 
                                 'validate sub category
-                                If gf_ValidatedNTFSSubCat(Trim(.Rows(iRow).Item("SourceSubCatCode")), Trim(.Rows(iRow).Item("SourceSubCat")), sSourceSubCatCode) = False Then
+                                If gf_ValidatedNTFSSubCat(Trim(IsDBStrNull(.Rows(iRow).Item("SourceSubCatCode"))), Trim(IsDBStrNull(.Rows(iRow).Item("SourceSubCat"))), sSourceSubCatCode) = False Then
                                     Call ps_ImportNTFSExcelValidation(tblErrorLog, "E", iRow + 1, sOriWsName, 14, "NTFS sub category (source)")
                                     gf_ValidatedImportDynForexExcel = False
                                     bResult = False
                                 End If
 
                                 'validate sub transaction
-                                If gf_ValidatedNTFSSubTranx(Trim(.Rows(iRow).Item("SourceSubTranxCode")), Trim(.Rows(iRow).Item("SourceSubTranx")), sSourceSubTranxCode) = False Then
+                                If gf_ValidatedNTFSSubTranx(Trim(IsDBStrNull(.Rows(iRow).Item("SourceSubTranxCode"))), Trim(IsDBStrNull(.Rows(iRow).Item("SourceSubTranx"))), sSourceSubTranxCode) = False Then
                                     Call ps_ImportNTFSExcelValidation(tblErrorLog, "G", iRow + 1, sOriWsName, 14, "NTFS sub transaction (source)")
                                     gf_ValidatedImportDynForexExcel = False
                                     bResult = False
@@ -244,7 +244,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                                     ' Here the source shares the target's sub category, so only
                                     ' the sub transaction code and name are compared. A match
                                     ' marks columns C to F with error 19.
-                                    If Trim(.Rows(iRow).Item("SubTranxCode")) = Trim(.Rows(iRow).Item("SourceSubTranxCode")) And Trim(.Rows(iRow).Item("SubTranx")) = Trim(.Rows(iRow).Item("SourceSubTranx")) Then
+                                    If Trim(IsDBStrNull(.Rows(iRow).Item("SubTranxCode"))) = Trim(IsDBStrNull(.Rows(iRow).Item("SourceSubTranxCode"))) And Trim(IsDBStrNull(.Rows(iRow).Item("SubTranx"))) = Trim(IsDBStrNull(.Rows(iRow).Item("SourceSubTranx"))) Then
 
                                         Call ps_ImportNTFSExcelValidation(tblErrorLog, "C", iRow + 1, sOriWsName, 19, "")
                                         Call ps_ImportNTFSExcelValidation(tblErrorLog, "D", iRow + 1, sOriWsName, 19, "")
@@ -258,7 +258,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
 
 
                                 'validate sub transaction
-                                If gf_ValidatedNTFSSubTranx(Trim(.Rows(iRow).Item("SourceSubTranxCode")), Trim(.Rows(iRow).Item("SourceSubTranx")), sSourceSubTranxCode) = False Then
+                                If gf_ValidatedNTFSSubTranx(Trim(IsDBStrNull(.Rows(iRow).Item("SourceSubTranxCode"))), Trim(IsDBStrNull(.Rows(iRow).Item("SourceSubTranx"))), sSourceSubTranxCode) = False Then
                                     Call ps_ImportNTFSExcelValidation(tblErrorLog, "E", iRow + 1, sOriWsName, 14, "NTFS sub transaction (source)")
                                     gf_ValidatedImportColForexExcel = False
                                     bResult = False
