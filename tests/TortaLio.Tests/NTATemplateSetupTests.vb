@@ -41,4 +41,39 @@ Public Class NTATemplateSetupTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PastedColumnShiftsTheOneReferenceOfASumFormula()
+        Dim asm As Assembly = Assembly.LoadFrom(GetType(TortaLio.W_NTA_TemplateSetup).Assembly.Location)
+        Using frm As Form = CType(asm.CreateInstance("TortaLio.W_NTA_TemplateSetup"), Form)
+            Run(frm, "W_NTA_TemplateSetup_Load", Nothing, EventArgs.Empty)
+            Dim dg As DrateTix.FMerge_DataGridViewEntry = CType(frm.Controls.Find("dgFormula", True)(0), DrateTix.FMerge_DataGridViewEntry)
+            dg.Columns.Add("No", "No")
+            dg.Columns.Add(New DrateTix.FMerge_DataGridViewEntry.DataGridViewDisableButtonColumn() With {.Name = "Edit"})
+            ' Template columns start at grid column 6, which is "B".
+            For Each sColumn As String In New String() {"C2", "C3", "C4", "C5", "B", "C"}
+                dg.Columns.Add(sColumn, sColumn)
+            Next
+            dg.Rows.Add(8)
+            dg.Rows(6).Cells("B").Value = "=SUM(B7)"
+
+            Dim dtblExtra As DataTable = CType(frm.GetType().GetField("dtblExtra", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), DataTable)
+            Dim dr As DataRow = dtblExtra.NewRow
+            dr("ColumnCode") = "B" : dr("RowCode") = "7" : dr("ExtraType") = "Formula" : dr("Formula") = "=SUM(B7)"
+            dtblExtra.Rows.Add(dr)
+
+            dg.CurrentCell = dg.Rows(6).Cells("B")
+            Dim mnu As ContextMenuStrip = dg.ContextMenuStrip
+            mnu.Items("ToolCopyColumn").Select()
+            GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(mnu, New Object() {EventArgs.Empty})
+            Assert.Equal("Paste column", mnu.Items("ToolPaste").Text)
+
+            dg.CurrentCell = dg.Rows(6).Cells("C")
+            Run(frm, "pgPasteColumn")
+
+            Dim drPasted() As DataRow = dtblExtra.Select("ColumnCode = 'C'")
+            Assert.Equal(1, drPasted.Length)
+            Assert.Equal("=SUM(C7)", drPasted(0)("Formula"))
+        End Using
+    End Sub
+
 End Class
