@@ -425,7 +425,7 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
         Dim sSql As String
 
         Try
-            ' Returns "" when no row matches or the query fails. Errors are not shown to the user.
+            ' Returns "" when no row matches. A failed query is passed on to the caller.
             gf_RetrieveExistingCode = ""
 
             dsNotesConvesionNotes = New DataSet
@@ -445,7 +445,7 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
             End With
         Catch ex As Exception
             gf_RetrieveExistingCode = ""
-            Exit Function
+            Throw
         End Try
 
     End Function
