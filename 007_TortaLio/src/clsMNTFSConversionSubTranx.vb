@@ -470,8 +470,7 @@ Public Class clsMNTFSConversionSubTranx
     End Function
 
     ''' <summary>
-    ''' Returns "" when no row matches, when Code is NULL, or when the query fails, so callers
-    ''' cannot tell these cases apart.
+    ''' Returns "" when no row matches. A failed query is passed on to the caller.
     ''' </summary>
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
         '[Comment] Retrieve the existing code from the database
@@ -503,7 +502,7 @@ Public Class clsMNTFSConversionSubTranx
 
             Return strCode
         Catch ex As Exception
-            Return ""
+            Throw
         End Try
 
     End Function
