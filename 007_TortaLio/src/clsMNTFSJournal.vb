@@ -1127,8 +1127,8 @@ Public Class clsMNTFSJournal
     End Function
 
     ''' <summary>
-    ''' Returns the rule's current code, or an empty string when the row is missing or the read
-    ''' fails. It is used only for the audit text.
+    ''' Returns the rule's current code, or an empty string when the row is missing. A failed read
+    ''' is passed on to the caller. It is used only for the audit text.
     ''' </summary>
     Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String) As String
         Dim dsData As DataSet
@@ -1151,6 +1151,7 @@ Public Class clsMNTFSJournal
             End With
         Catch ex As Exception
             gf_RetrieveRecord = ""
+            Throw
         End Try
     End Function
 
