@@ -665,8 +665,8 @@ Public Class clsMNTFSSubGrExportNature
     End Function
 
     ''' <summary>
-    ''' Returns the trimmed code for the ID within the current group. Returns "" when no row matches
-    ''' or the query fails.
+    ''' Returns the trimmed code for the ID within the current group. Returns "" when no row matches;
+    ''' a failed query is passed on to the caller.
     ''' </summary>
     Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String) As String
         Dim dsData As DataSet
@@ -690,6 +690,7 @@ Public Class clsMNTFSSubGrExportNature
 
         Catch ex As Exception
             gf_RetrieveRecord = ""
+            Throw
         End Try
 
     End Function
