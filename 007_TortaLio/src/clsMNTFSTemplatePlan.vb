@@ -543,6 +543,7 @@ Public Class clsMNTFSTemplatePlan
 
         Catch oExcept As Exception
             gf_RetrieveRecord = ""
+            Throw
         End Try
     End Function
 
