@@ -332,7 +332,7 @@ Public Class clsMNotesCategoryType
 
     ''' <summary>
     ''' Returns the current Code for the key within the group. It returns an empty string when there
-    ''' is no row or an error occurs.
+    ''' is no row; an error is passed on to the caller.
     ''' </summary>
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
 
@@ -363,6 +363,7 @@ Public Class clsMNotesCategoryType
 
         Catch ex As Exception
             gf_RetrieveExistingCode = ""
+            Throw
         End Try
     End Function
 
