@@ -441,8 +441,8 @@ Public Class clsMNotesMainCategory
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            ' Stays empty when no row matches. The Catch below also returns an
-                            ' empty string, so callers then log an empty code.
+                            ' Stays empty when no row matches. The Catch below passes a failed
+                            ' query on to the caller.
                             strCode = .Rows(0).Item("Code")
                         End If
                     End With
@@ -450,7 +450,7 @@ Public Class clsMNotesMainCategory
             End With
             Return strCode
         Catch ex As Exception
-            Return ""
+            Throw
         End Try
     End Function
 
