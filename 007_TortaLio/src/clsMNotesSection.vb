@@ -307,7 +307,7 @@ Public Class clsMNotesSection
         End Try
     End Function
     ''' <summary>
-    ''' Returns "" when no row matches or the query fails.
+    ''' Returns "" when no row matches. A failed query is passed on to the caller.
     ''' </summary>
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
         Try
@@ -340,6 +340,7 @@ Public Class clsMNotesSection
             dsFinCode = Nothing
         Catch ex As Exception
             gf_RetrieveExistingCode = ""
+            Throw
         End Try
     End Function
     Public Overloads Function gf_DeleteRecord(ByRef sFinNotesSectionCode As String, ByRef sFormName As String) As Boolean
