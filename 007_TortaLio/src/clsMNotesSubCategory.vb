@@ -434,7 +434,7 @@ Public Class clsMNotesSubCategory
     End Function
 
     ''' <summary>
-    ''' Returns the stored Code for a key, or "" when there is no row or any error occurs.
+    ''' Returns the stored Code for a key, or "" when there is no row. An error is passed on to the caller.
     ''' </summary>
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
         Dim sqlCommand As String
@@ -461,6 +461,7 @@ Public Class clsMNotesSubCategory
 
         Catch ex As Exception
             gf_RetrieveExistingCode = ""
+            Throw
         End Try
     End Function
 
