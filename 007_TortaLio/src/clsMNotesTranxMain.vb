@@ -479,7 +479,7 @@ Public Class clsMNotesTranxMain
     ''' </summary>
     ''' <returns>string</returns>
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
-        ' Returns "" when no row matches or the query throws. Errors are not shown here.
+        ' Returns "" when no row matches. A failed query is passed on to the caller.
         Dim dtsData As DataSet
         Dim dtbData As DataTable
         Dim strSelect As String
@@ -503,6 +503,7 @@ Public Class clsMNotesTranxMain
             End With
         Catch ex As Exception
             gf_RetrieveExistingCode = ""
+            Throw
         End Try
 
     End Function
