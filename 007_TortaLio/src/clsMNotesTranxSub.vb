@@ -401,8 +401,8 @@ Public Class clsMNotesTranxSub
     End Function
 
     ''' <summary>
-    ''' Returns the stored Code for the given id. It returns "" when no row matches or when the
-    ''' query throws, and the error is not reported.
+    ''' Returns the stored Code for the given id. It returns "" when no row matches; when the
+    ''' query throws, the error is passed on to the caller.
     ''' </summary>
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
         Try
@@ -428,6 +428,7 @@ Public Class clsMNotesTranxSub
             End With
         Catch ex As Exception
             gf_RetrieveExistingCode = ""
+            Throw
         End Try
     End Function
 
