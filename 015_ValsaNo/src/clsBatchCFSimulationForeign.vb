@@ -832,8 +832,8 @@ ExitFunc:
                 Dim strStringName As String = sLocationFile
                 ' ".xlsx" is stripped before ".xls". In the other order, "Report.xlsx" would
                 ' become "Reportx". Case is ignored, so "Report.XLS" gives "Report".
-                strStringName = Regex.Replace(strStringName, ".xlsx", "", RegexOptions.IgnoreCase)
-                strStringName = Regex.Replace(strStringName, ".xls", "", RegexOptions.IgnoreCase)
+                strStringName = Regex.Replace(strStringName, "\.xlsx$", "", RegexOptions.IgnoreCase)
+                strStringName = Regex.Replace(strStringName, "\.xls$", "", RegexOptions.IgnoreCase)
                 sLocationFile = strStringName
 
             End If

@@ -511,8 +511,8 @@ Public Class clsBatchCashFlowSimulation
                 Dim sShortName As String = If(blnIsGroup, gf_RetrieveGroupShortName(sEntity), New clsBatchRptAdvIntercoDetails().gf_RetrieveEntityShortName(sEntity))
                 sLocationFile = "CF_Simulation_" & sShortName & "_" & CurrentYear & "_" & New clsCommonUseCode().gf_RetriveExportSelectedFiscalPeriod(cboPeriod)
             Else
-                sLocationFile = System.Text.RegularExpressions.Regex.Replace(sLocationFile, ".xlsx", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                sLocationFile = System.Text.RegularExpressions.Regex.Replace(sLocationFile, ".xls", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                sLocationFile = System.Text.RegularExpressions.Regex.Replace(sLocationFile, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                sLocationFile = System.Text.RegularExpressions.Regex.Replace(sLocationFile, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             End If
             clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(sLocationFile)
 

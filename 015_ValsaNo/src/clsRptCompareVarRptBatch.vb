@@ -595,10 +595,10 @@ Public Class clsRptCompareVarRptBatch
                 Dim sExcelFNme As String
                 sExcelFNme = strFileName
                 ' ".xlsx" is removed before ".xls". Otherwise "Report.xlsx" would become
-                ' "Reportx". Both patterns are regular expressions matched anywhere in the name,
-                ' ignoring case, so "Report.XLS" becomes "Report".
-                sExcelFNme = System.Text.RegularExpressions.Regex.Replace(sExcelFNme, ".xlsx", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                sExcelFNme = System.Text.RegularExpressions.Regex.Replace(sExcelFNme, ".xls", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                ' "Reportx". Both patterns match only at the end of the name, ignoring case, so
+                ' "Report.XLS" becomes "Report".
+                sExcelFNme = System.Text.RegularExpressions.Regex.Replace(sExcelFNme, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                sExcelFNme = System.Text.RegularExpressions.Regex.Replace(sExcelFNme, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 strFileName = sExcelFNme
             End If
 

@@ -534,8 +534,8 @@ Public Class clsRptEditCOAMappingBatch
                 lstrFileName = sFileName
                 ' A user-typed name may include an Excel extension. It is removed here because
                 ' ".xls" is appended when the path is built.
-                lstrFileName = System.Text.RegularExpressions.Regex.Replace(lstrFileName, ".xlsx", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                lstrFileName = System.Text.RegularExpressions.Regex.Replace(lstrFileName, ".xls", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                lstrFileName = System.Text.RegularExpressions.Regex.Replace(lstrFileName, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                lstrFileName = System.Text.RegularExpressions.Regex.Replace(lstrFileName, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 sFileName = lstrFileName
             End If
 

@@ -77,8 +77,8 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                 sTempName = strFileName
                 ' Strip ".xlsx" before ".xls", otherwise "Book.xlsx" would lose ".xls" first and
                 ' leave "Bookx".
-                sTempName = System.Text.RegularExpressions.Regex.Replace(sTempName, ".xlsx", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                sTempName = System.Text.RegularExpressions.Regex.Replace(sTempName, ".xls", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                sTempName = System.Text.RegularExpressions.Regex.Replace(sTempName, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                sTempName = System.Text.RegularExpressions.Regex.Replace(sTempName, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 strFileName = sTempName
             End If
             clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strFileName)

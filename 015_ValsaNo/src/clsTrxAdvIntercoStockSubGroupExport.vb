@@ -267,8 +267,8 @@ Public Class clsTrxAdvIntercoStockSubGroupExport
             Else
                 ' ".xlsx" is removed before ".xls". In the other order "Book.xlsx" would lose
                 ' ".xls" first and leave "Bookx".
-                strFileName = Regex.Replace(strFileName, ".xlsx", "", RegexOptions.IgnoreCase)
-                strFileName = Regex.Replace(strFileName, ".xls", "", RegexOptions.IgnoreCase)
+                strFileName = Regex.Replace(strFileName, "\.xlsx$", "", RegexOptions.IgnoreCase)
+                strFileName = Regex.Replace(strFileName, "\.xls$", "", RegexOptions.IgnoreCase)
             End If
 
             gs_ReplaceFileNameNotAllowSpecialChar(strFileName)

@@ -243,10 +243,10 @@ Public Class clsTrxCFSubGroupAcqDispExport
                 Dim sPattern As String = strFileName
                 ' ".xlsx" must be stripped before ".xls". In the other order "Plan.xlsx" would
                 ' become "Planx".
-                sPattern = Regex.Replace(sPattern, ".xlsx", "", RegexOptions.IgnoreCase)
+                sPattern = Regex.Replace(sPattern, "\.xlsx$", "", RegexOptions.IgnoreCase)
 
                 'ValidateInput if  .xls into file
-                sPattern = Regex.Replace(sPattern, ".xls", "", RegexOptions.IgnoreCase)
+                sPattern = Regex.Replace(sPattern, "\.xls$", "", RegexOptions.IgnoreCase)
                 strFileName = sPattern
             End If
 

@@ -287,8 +287,8 @@ Public Class clsTrxCashFlowSubGroupForexExport
                 sFile = strFileName
                 ' ".xlsx" is stripped before ".xls". In the other order, "Budget.xlsx" would
                 ' become "Budgetx".
-                sFile = Text.RegularExpressions.Regex.Replace(sFile, ".xlsx", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
-                sFile = Text.RegularExpressions.Regex.Replace(sFile, ".xls", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
+                sFile = Text.RegularExpressions.Regex.Replace(sFile, "\.xlsx$", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
+                sFile = Text.RegularExpressions.Regex.Replace(sFile, "\.xls$", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
                 strFileName = sFile
             End If
             ' The name is finalised here. The existence check, the report export and the reopen

@@ -1328,8 +1328,8 @@ Public Class clsTrxCompareCOABatch
             Else
                 ' ".xlsx" is removed before ".xls". In the other order, "Map.xlsx" would become
                 ' "Mapx".
-                lShortFilename = Regex.Replace(strFileName, ".xlsx", "", RegexOptions.IgnoreCase)
-                lShortFilename = Regex.Replace(lShortFilename, ".xls", "", RegexOptions.IgnoreCase)
+                lShortFilename = Regex.Replace(strFileName, "\.xlsx$", "", RegexOptions.IgnoreCase)
+                lShortFilename = Regex.Replace(lShortFilename, "\.xls$", "", RegexOptions.IgnoreCase)
                 strFileName = lShortFilename
             End If
 

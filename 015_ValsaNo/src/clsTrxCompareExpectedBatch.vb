@@ -719,8 +719,8 @@ Public Class clsTrxCompareExpectedBatch
                                       clsData.CurrentPeriod
             Else
                 'remove .xls/.xlsx from the 'expected template' filename
-                strFileName = System.Text.RegularExpressions.Regex.Replace(strFileName, ".xlsx", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                strFileName = System.Text.RegularExpressions.Regex.Replace(strFileName, ".xls", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                strFileName = System.Text.RegularExpressions.Regex.Replace(strFileName, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                strFileName = System.Text.RegularExpressions.Regex.Replace(strFileName, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             End If
 
 

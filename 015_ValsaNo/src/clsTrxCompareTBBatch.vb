@@ -1387,8 +1387,8 @@ Public Class clsTrxCompareTBBatch
                 strFileName = strFileName
                 ' ".xlsx" must be removed before ".xls". The other order would leave a trailing
                 ' "x".
-                strFileName = System.Text.RegularExpressions.Regex.Replace(strFileName, ".xlsx", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                strFileName = System.Text.RegularExpressions.Regex.Replace(strFileName, ".xls", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                strFileName = System.Text.RegularExpressions.Regex.Replace(strFileName, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                strFileName = System.Text.RegularExpressions.Regex.Replace(strFileName, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 strFileName = strFileName
             End If
 

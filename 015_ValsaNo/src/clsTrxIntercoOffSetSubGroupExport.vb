@@ -330,8 +330,8 @@ Public Class clsTrxIntercoOffSetSubGroupExport
                 ' ".xlsx" has to be stripped before ".xls". In the other order "Book.xlsx"
                 ' would become "Bookx" instead of "Book". The extension is stripped because
                 ' ".xls" is appended to every path below.
-                sfName = Regex.Replace(sfName, ".xlsx", "", RegexOptions.IgnoreCase)
-                sfName = Regex.Replace(sfName, ".xls", "", RegexOptions.IgnoreCase)
+                sfName = Regex.Replace(sfName, "\.xlsx$", "", RegexOptions.IgnoreCase)
+                sfName = Regex.Replace(sfName, "\.xls$", "", RegexOptions.IgnoreCase)
                 sImportFileName = sfName
             End If
 

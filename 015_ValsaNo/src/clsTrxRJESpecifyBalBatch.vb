@@ -632,8 +632,8 @@ Public Class clsTrxRJESpecifyBalBatch
                 ' ".xlsx" must be stripped before ".xls". In the other order "Name.xlsx" would
                 ' become "Namex". The extension is removed because ".xls" is appended when the
                 ' rendered file is opened below.
-                strFileName = Regex.Replace(strFileName, ".xlsx", "", RegexOptions.IgnoreCase)    'Ensure xlsx file can be handled by this function
-                strFileName = Regex.Replace(strFileName, ".xls", "", RegexOptions.IgnoreCase)    'Ensure xls file can be handled by this function
+                strFileName = Regex.Replace(strFileName, "\.xlsx$", "", RegexOptions.IgnoreCase)    'Ensure xlsx file can be handled by this function
+                strFileName = Regex.Replace(strFileName, "\.xls$", "", RegexOptions.IgnoreCase)    'Ensure xls file can be handled by this function
             End If
             pclsTrxAdvIntercoStockImportBatch.gf_ExecuteExcel(True, rptRptViewer, dsExport, strReportType, strDSName, strRDLCFileName, strFileName, strReportName, strDefaultDirectory, strLocation)
             xlExcelBook = xlApp.Workbooks.Open(strLocation & "\" & strFileName & ".xls")

@@ -147,8 +147,8 @@ Partial Public Class clsAutomationAdvInterCoStock
                 ' The longer extension is removed first; removing ".xls" first would leave a
                 ' trailing "x" from ".xlsx". For example, "Stock.XLSX" becomes "Stock" and is then
                 ' checked and saved as folder\Stock.xls.
-                temp = Regex.Replace(temp, ".xlsx", "", RegexOptions.IgnoreCase)
-                temp = Regex.Replace(temp, ".xls", "", RegexOptions.IgnoreCase)
+                temp = Regex.Replace(temp, "\.xlsx$", "", RegexOptions.IgnoreCase)
+                temp = Regex.Replace(temp, "\.xls$", "", RegexOptions.IgnoreCase)
                 strDesFileName = temp
             End If
             gs_ReplaceFileNameNotAllowSpecialChar(strDesFileName)

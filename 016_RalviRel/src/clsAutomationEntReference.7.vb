@@ -41,8 +41,8 @@ Partial Public Class clsAutomationEntReference
             Else
                 ' The .xlsx pattern must be stripped before .xls. In the other order "Report.xlsx"
                 ' would become "Reportx"; in this order it becomes "Report".
-                lFileName = System.Text.RegularExpressions.Regex.Replace(lFileName, ".xlsx", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                lFileName = System.Text.RegularExpressions.Regex.Replace(lFileName, ".xls", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                lFileName = System.Text.RegularExpressions.Regex.Replace(lFileName, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                lFileName = System.Text.RegularExpressions.Regex.Replace(lFileName, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             End If
 
             gs_ReplaceFileNameNotAllowSpecialChar(lFileName)
