@@ -538,7 +538,7 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                         strCommentTwo = clsExtended.IsDBStrNull(.Rows(intCommentTwoIndex + 1).Item(0))
 
                         'Comment I limit to 1000 characters
-                        If .Rows(intCommentTwoIndex - 3).Item(0) <> "Comment I" Then
+                        If clsExtended.IsDBStrNull(.Rows(intCommentTwoIndex - 3).Item(0)) <> "Comment I" Then
                             gclsError.gf_ErrorHandler("InvalidIncorrectFile", _
                                                       MessageBoxButtons.OK, _
                                                       MessageBoxIcon.Error, False)
