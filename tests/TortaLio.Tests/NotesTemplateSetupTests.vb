@@ -40,4 +40,29 @@ Public Class NotesTemplateSetupTests
         Assert.Equal("G", tblErrorLog.Rows(0)("ColumnIndex"))
     End Sub
 
+    <Fact>
+    Public Sub ConsoleRowWhoseRateOptionWasNeverSetIsMarkedForARateOption()
+        Using New MessageBoxCloser
+            Dim dg As New DrateTix.FMerge_DataGridViewEntry
+            dg.AllowUserToAddRows = False
+            For Each sColumn As String In New String() {"No", "Fin_Notes_SubTranx_Code", "RangeType", "SubTranxCode", "Fin_Notes_Section_Code", "Edit", "colA01"}
+                dg.Columns.Add(sColumn, sColumn)
+            Next
+            dg.Rows.Add(8)
+            dg.Rows(6).Cells("Fin_Notes_SubTranx_Code").Value = "11"
+            dg.Rows(6).Cells("colA01").Tag = "Forex1"
+
+            ' The row option of a sub-transaction whose rate option was never chosen holds a null.
+            Dim dtblRowOption As New DataTable
+            dtblRowOption.Columns.Add("Fin_Notes_SubTranx_Code", GetType(String))
+            dtblRowOption.Columns.Add("RateOption", GetType(String))
+            dtblRowOption.Rows.Add("11", DBNull.Value)
+
+            Dim blnValid As Boolean = New TortaLio.clsWNTFSTemplateSetup().gf_Validate(dg, New DataTable, New DataTable, New DataTable, dtblRowOption)
+
+            Assert.False(blnValid)
+            Assert.Equal(FMergeBusiness.clsError.resourcesError.GetString("InvRowRateOption"), dg.Rows(6).Cells("No").ErrorText)
+        End Using
+    End Sub
+
 End Class
