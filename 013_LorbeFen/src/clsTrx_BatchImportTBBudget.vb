@@ -1266,7 +1266,7 @@ Public Class clsTrx_BatchImportTBBudget
                 ' Extension check keeps only true ".xls" files, because ".xlsx" files are
                 ' collected by the next loop and would otherwise be listed twice.
                 For Each xFile In xPath.GetFiles("*.xls")
-                    If xFile.Extension = ".xls" Then
+                    If String.Equals(xFile.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
                         tmpFileName = xFile.Name
                         tmpFileExt = xFile.Extension
                         tmpFileNameNoExt = xFile.Name.Replace(tmpFileExt, "")
@@ -1344,9 +1344,9 @@ Public Class clsTrx_BatchImportTBBudget
 
                                 ' When several files match, the first one wins. The order is the
                                 ' listing order, with ".xls" files ahead of ".xlsx" files.
-                                Dim aryResult() As DataRow = dtxFile.Select("FileNameNoExtWithSpace LIKE '% " & sComName & " %'" _
-                                & " OR FileNameNoExtWithSpace = ' " & sComName & " '" _
-                                & " OR FileNameNoExtWithSpace LIKE '% " & sComName & " '")
+                                Dim aryResult() As DataRow = dtxFile.Select("FileNameNoExtWithSpace LIKE '% " & sComName.Replace("'", "''") & " %'" _
+                                & " OR FileNameNoExtWithSpace = ' " & sComName.Replace("'", "''") & " '" _
+                                & " OR FileNameNoExtWithSpace LIKE '% " & sComName.Replace("'", "''") & " '")
 
                                 If aryResult.Length > 0 Then
                                     .Rows(iRowCount).Cells("FileName").Value = aryResult(0)("FileName")
@@ -1371,9 +1371,9 @@ Public Class clsTrx_BatchImportTBBudget
                                     clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(sComName)
                                     sComName = sComName.ToLower
 
-                                    Dim aryResult() As DataRow = dtxFile.Select("FileNameNoExtWithSpace LIKE '% " & sComName & " %'" _
-                                    & " OR FileNameNoExtWithSpace = ' " & sComName & " '" _
-                                    & " OR FileNameNoExtWithSpace LIKE '% " & sComName & " '")
+                                    Dim aryResult() As DataRow = dtxFile.Select("FileNameNoExtWithSpace LIKE '% " & sComName.Replace("'", "''") & " %'" _
+                                    & " OR FileNameNoExtWithSpace = ' " & sComName.Replace("'", "''") & " '" _
+                                    & " OR FileNameNoExtWithSpace LIKE '% " & sComName.Replace("'", "''") & " '")
 
                                     If aryResult.Length > 0 Then
                                         .Rows(iRowCount).Cells("FileName").Value = aryResult(0)("FileName")
