@@ -351,7 +351,7 @@ ExitLine:
                     ' .xlsx, so this exact check keeps .xlsx files out of this pass. The second
                     ' scan adds them, and without this check each one would be listed twice. The
                     ' check is case-sensitive, so a file ending in .XLS is skipped here.
-                    If aXlsFile.Extension = ".xls" Then
+                    If String.Equals(aXlsFile.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
                         sName = aXlsFile.Name
                         sExtName = aXlsFile.Extension
                         sFileNameWithoutExt = aXlsFile.Name
