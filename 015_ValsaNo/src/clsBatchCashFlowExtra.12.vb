@@ -95,7 +95,7 @@ Partial Public Class clsBatchCashFlowExtra
 
                     ' The "*.xls" pattern also returns .xlsx files, so this check keeps them from
                     ' being added twice, since the next scan adds them.
-                    If filXls.Extension = ".xls" Then
+                    If String.Equals(filXls.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
                         strFile = filXls.Name
                         strExt = filXls.Extension
                         strFileNoExt = filXls.Name
