@@ -318,7 +318,7 @@ Public Class clsTrxCompareBatchCommon
                 ' ".xlsx" files. The check on the next line stops them being added twice, because
                 ' the second loop adds them.
                 For Each File As FileInfo In dir.GetFiles("*.xls")
-                    If File.Extension = ".xls" Then
+                    If String.Equals(File.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
 
                         Dim sFileFullName As String = File.Name
                         Dim sFileExt As String = File.Extension
@@ -407,7 +407,7 @@ Public Class clsTrxCompareBatchCommon
                                 ' the description "north branch" but not "north". When several
                                 ' files match, the first row in dtExcel wins, and all .xls rows
                                 ' are added before the .xlsx rows.
-                                Dim dr As DataRow() = dtExcel.Select("FileNameNoExtWithSpace LIKE '% " & EntityDesc & " %' OR FileNameNoExtWithSpace = ' " & EntityDesc & " ' OR FileNameNoExtWithSpace LIKE '% " & EntityDesc & " '")
+                                Dim dr As DataRow() = dtExcel.Select("FileNameNoExtWithSpace LIKE '% " & EntityDesc.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & EntityDesc.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & EntityDesc.Replace("'", "''") & " '")
                                 'show excel found
                                 If dr.Length > 0 Then
                                     .Rows(i).Cells("FileName").Value = dr(0).Item("FileName")
@@ -432,7 +432,7 @@ Public Class clsTrxCompareBatchCommon
                                     gs_ReplaceFileNameNotAllowSpecialChar(EntityDesc)
                                     EntityDesc = EntityDesc.ToLower
 
-                                    Dim dr As DataRow() = dtExcel.Select("FileNameNoExtWithSpace LIKE '% " & EntityDesc & " %' OR FileNameNoExtWithSpace = ' " & EntityDesc & " ' OR FileNameNoExtWithSpace LIKE '% " & EntityDesc & " '")
+                                    Dim dr As DataRow() = dtExcel.Select("FileNameNoExtWithSpace LIKE '% " & EntityDesc.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & EntityDesc.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & EntityDesc.Replace("'", "''") & " '")
                                     'show excel found
                                     If dr.Length > 0 Then
                                         .Rows(i).Cells("FileName").Value = dr(0).Item("FileName")
