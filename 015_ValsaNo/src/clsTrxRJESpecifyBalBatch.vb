@@ -2090,7 +2090,7 @@ Public Class clsTrxRJESpecifyBalBatch
                 ' files so that the ".xlsx" pass below does not add them a second time.
                 files = dirInfo.GetFiles("*.xls")
                 For Each xlsFile As System.IO.FileInfo In files
-                    If xlsFile.Extension = ".xls" Then
+                    If String.Equals(xlsFile.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
                         bFileName = xlsFile.Name
                         bExt = xlsFile.Extension
                         bExtFileName = xlsFile.Name
@@ -2171,7 +2171,7 @@ Public Class clsTrxRJESpecifyBalBatch
                                 ' before matching.
                                 gs_ReplaceFileNameNotAllowSpecialChar(sFileName)
                                 sFileName = sFileName.ToLower
-                                Dim arrFilesDetail() As DataRow = dtbAllFiles.Select("FileNameNoExtWithSpace LIKE '% " & sFileName & " %' OR FileNameNoExtWithSpace = ' " & sFileName & " ' OR FileNameNoExtWithSpace LIKE '% " & sFileName & " '")
+                                Dim arrFilesDetail() As DataRow = dtbAllFiles.Select("FileNameNoExtWithSpace LIKE '% " & sFileName.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & sFileName.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & sFileName.Replace("'", "''") & " '")
                                 If arrFilesDetail.Length > 0 Then
                                     .Rows(iRow).Cells("FileName").Value = arrFilesDetail(0)("FileName")
                                     .Rows(iRow).Cells("Select").Value = True
@@ -2194,7 +2194,7 @@ Public Class clsTrxRJESpecifyBalBatch
                                     sFileName = arrFiles(0)("Short_Description")
                                     gs_ReplaceFileNameNotAllowSpecialChar(sFileName)
                                     sFileName = sFileName.ToLower
-                                    Dim arrFilesDetail() As DataRow = dtbAllFiles.Select("FileNameNoExtWithSpace LIKE '% " & sFileName & " %' OR FileNameNoExtWithSpace = ' " & sFileName & " ' OR FileNameNoExtWithSpace LIKE '% " & sFileName & " '")
+                                    Dim arrFilesDetail() As DataRow = dtbAllFiles.Select("FileNameNoExtWithSpace LIKE '% " & sFileName.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & sFileName.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & sFileName.Replace("'", "''") & " '")
                                     If arrFilesDetail.Length > 0 Then
                                         .Rows(iRow).Cells("FileName").Value = arrFilesDetail(0)("FileName")
                                         iMatchRecord = iMatchRecord + 1
