@@ -856,7 +856,7 @@ Public Class clsTrx_BatchImportMapping
                 For Each fiExcel In aryFiExcel2003
                     ' This test keeps the first pass to exact ".xls" extensions. Those files go
                     ' through the .xlsx pass instead.
-                    If fiExcel.Extension = ".xls" Then
+                    If String.Equals(fiExcel.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
                         strFileName = fiExcel.Name
                         strExtName = fiExcel.Extension
                         strFileNameNoExt = fiExcel.Name
@@ -937,7 +937,7 @@ Public Class clsTrx_BatchImportMapping
                                 clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strEntityShortDesceiption)
                                 strEntityShortDesceiption = strEntityShortDesceiption.ToLower
                                 '' Changes based on case 0001122 - Validate falsely.
-                                arydasRows = dtaFile.Select("FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " %' OR FileNameNoExtWithSpace = ' " & strEntityShortDesceiption & " ' OR FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " '")
+                                arydasRows = dtaFile.Select("FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & strEntityShortDesceiption.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption.Replace("'", "''") & " '")
                                 If arydasRows.Length > 0 Then
                                     .Rows(intRow).Cells("FileName").Value = arydasRows(0).Item("FileName")
                                     .Rows(intRow).Cells("Select").Value = True
@@ -960,7 +960,7 @@ Public Class clsTrx_BatchImportMapping
                                     clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strEntityShortDesceiption)
                                     strEntityShortDesceiption = strEntityShortDesceiption.ToLower
                                     '' Changes based on case 0001122 - Validate falsely.
-                                    arydasRows = dtaFile.Select("FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " %' OR FileNameNoExtWithSpace = ' " & strEntityShortDesceiption & " ' OR FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " '")
+                                    arydasRows = dtaFile.Select("FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & strEntityShortDesceiption.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption.Replace("'", "''") & " '")
                                     If arydasRows.Length > 0 Then
                                         .Rows(intRow).Cells("FileName").Value = arydasRows(0).Item("FileName")
                                         intCountMark = intCountMark + 1
