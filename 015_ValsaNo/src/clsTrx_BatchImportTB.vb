@@ -1585,7 +1585,7 @@ Public Class clsTrx_BatchImportTB
 
                 excelFileInFolder = excelDirectory.GetFiles("*.xls")
                 For Each efile In excelFileInFolder
-                    If efile.Extension = ".xls" Then
+                    If String.Equals(efile.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
                         strExcelFileName = efile.Name
                         strExtension = efile.Extension
 
@@ -1668,7 +1668,7 @@ Public Class clsTrx_BatchImportTB
                                 FMergeBusiness.clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strName)
 
                                 strName = strName.ToLower
-                                Dim drFiles As DataRow() = dtFileList.Select("FileNameNoExtWithSpace LIKE '% " & strName & " %' OR FileNameNoExtWithSpace = ' " & strName & " ' OR FileNameNoExtWithSpace LIKE '% " & strName & " '")
+                                Dim drFiles As DataRow() = dtFileList.Select("FileNameNoExtWithSpace LIKE '% " & strName.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & strName.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & strName.Replace("'", "''") & " '")
                                 If drFiles.Length > 0 Then
                                     .Rows(intRow).Cells("FileName").Value = drFiles(0)("FileName")
                                     .Rows(intRow).Cells("Select").Value = True
@@ -1693,7 +1693,7 @@ Public Class clsTrx_BatchImportTB
                                     strName = drShareholder(0)("Short_Description")
                                     FMergeBusiness.clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strName)
                                     strName = strName.ToLower
-                                    Dim drFiles As DataRow() = dtFileList.Select("FileNameNoExtWithSpace LIKE '% " & strName & " %' OR FileNameNoExtWithSpace = ' " & strName & " ' OR FileNameNoExtWithSpace LIKE '% " & strName & " '")
+                                    Dim drFiles As DataRow() = dtFileList.Select("FileNameNoExtWithSpace LIKE '% " & strName.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & strName.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & strName.Replace("'", "''") & " '")
                                     If drFiles.Length > 0 Then
                                         .Rows(intRow).Cells("FileName").Value = drFiles(0)("FileName")
                                         iCalCount = iCalCount + 1
