@@ -428,7 +428,7 @@ Public Class clsTrx_BatchImportTBAssociate
                 ' "*.xls" returns .xlsx files too. The extension test keeps them from being listed
                 ' twice, since the loop below adds them.
                 For Each filBase As System.IO.FileInfo In dirF.GetFiles("*.xls")
-                    If filBase.Extension = ".xls" Then
+                    If String.Equals(filBase.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
                         Dim sFileName As String
                         Dim sExtName As String
                         Dim sFileNameNoExt As String
