@@ -646,7 +646,7 @@ Public Class Trx_FormatTB
 
 
                     For Each FileS In fileexcelxls
-                        If FileS.Extension = ".xls" Then
+                        If String.Equals(FileS.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
                             ' formatting dgExcel
                             Me.dgExcel.Rows.Add()
                             Me.dgExcel.Rows(Me.dgExcel.RowCount - 1).Cells(0).Value = FileS.Name
