@@ -1423,7 +1423,7 @@ Public Class clsTrxTBFormatPL2RE
                 'Get data from excel file path
                 fileList = objDirInfo.GetFiles("*.xls")
                 For Each fileObj In fileList
-                    If fileObj.Extension = ".xls" Then
+                    If String.Equals(fileObj.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
                         strFileName = fileObj.Name
                         strExtName = fileObj.Extension
                         strFileNameNoExt = fileObj.Name
@@ -1505,9 +1505,9 @@ Public Class clsTrxTBFormatPL2RE
                                 clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strGroupEntitiesTBDesc)
                                 strGroupEntitiesTBDesc = strGroupEntitiesTBDesc.ToLower
 
-                                dr = dtExcelFile.Select("FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc & " %'" & _
-                                                        " OR FileNameNoExtWithSpace = ' " & strGroupEntitiesTBDesc & " '" & _
-                                                        " OR FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc & " '")
+                                dr = dtExcelFile.Select("FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc.Replace("'", "''") & " %'" & _
+                                                        " OR FileNameNoExtWithSpace = ' " & strGroupEntitiesTBDesc.Replace("'", "''") & " '" & _
+                                                        " OR FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc.Replace("'", "''") & " '")
 
                                 ' The first matching file wins when several names contain the
                                 ' description.
@@ -1539,9 +1539,9 @@ Public Class clsTrxTBFormatPL2RE
                                     clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strGroupEntitiesTBDesc)
                                     strGroupEntitiesTBDesc = strGroupEntitiesTBDesc.ToLower
 
-                                    dr = dtExcelFile.Select("FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc & " %'" & _
-                                                            " OR FileNameNoExtWithSpace = ' " & strGroupEntitiesTBDesc & " '" & _
-                                                            " OR FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc & " '")
+                                    dr = dtExcelFile.Select("FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc.Replace("'", "''") & " %'" & _
+                                                            " OR FileNameNoExtWithSpace = ' " & strGroupEntitiesTBDesc.Replace("'", "''") & " '" & _
+                                                            " OR FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc.Replace("'", "''") & " '")
 
 
 
