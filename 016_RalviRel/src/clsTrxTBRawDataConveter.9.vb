@@ -360,7 +360,7 @@ Partial Public Class clsTrxTBRawDataConveter : Inherits clsData
                 Dim fi As IO.FileInfo
                 For Each fi In aryFI
                     'For xls only
-                    If fi.Extension = ".xls" Then
+                    If String.Equals(fi.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
 
                         Dim drNewRow As DataRow
 
