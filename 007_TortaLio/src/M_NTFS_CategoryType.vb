@@ -275,6 +275,7 @@ Public Class M_NTFS_CategoryType
                         Exit For
                     End If
                 End If
+                If i = dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = ""
             Next
         Else
             txtMainCategoryCode.Focus()
