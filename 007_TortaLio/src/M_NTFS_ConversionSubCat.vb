@@ -760,6 +760,7 @@ Public Class M_NTFS_ConversionSubCat
                     End If
                 End If
             Next
+            If iLoop > dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = ""
             '-------------------------------------------------------------------------------
             '   Any other tab will get into this loop and set current account type.
             '-------------------------------------------------------------------------------
