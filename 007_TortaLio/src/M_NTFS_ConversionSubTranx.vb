@@ -405,7 +405,7 @@ Public Class M_NTFS_ConversionSubTranx
                 ' Skips the first and last columns. Each string column gets a filter such as "Code
                 ' Like '%A''B%'" for the text A'B, with quotes doubled. The loop stops at the
                 ' first column with MaxLength > 0 whose filter matches rows. If none matches, the
-                ' last filter set stays on the view.
+                ' filter is cleared again.
                 For liIdx As Integer = 1 To dtTable.Columns.Count - 2
                     If dtTable.Columns(liIdx).DataType.Equals(GetType(String)) Then
                         dtTable.DefaultView.RowFilter = "" & dtTable.Columns(liIdx).ColumnName & " Like '%" & pf_EscapeLikeValue(lFilter) & "%'"
@@ -416,6 +416,7 @@ Public Class M_NTFS_ConversionSubTranx
                             Exit For
                         End If
                     End If
+                    If liIdx = dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = ""
                 Next
 
             End If
