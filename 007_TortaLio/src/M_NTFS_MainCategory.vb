@@ -331,6 +331,7 @@ Public Class M_NTFS_MainCategory
                             Exit For
                         End If
                     End If
+                    If i = dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = ""
                 Next
             End If
         Else
