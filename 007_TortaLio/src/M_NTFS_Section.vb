@@ -276,6 +276,7 @@ Public Class M_NTFS_Section
                 End If
 
             Next
+            If i > dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = ""
         Else
             txtMainCategoryCode.Focus()
             mblnDirty = Modified.No
