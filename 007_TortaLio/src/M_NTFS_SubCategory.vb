@@ -436,7 +436,7 @@ Public Class M_NTFS_SubCategory
                 ' Columns run from 1 to Count - 2, so the first and last columns of the summary
                 ' table are never filtered. Each string column replaces the previous RowFilter.
                 ' The first column with MaxLength > 0 whose filter leaves at least one row stops
-                ' the loop. If none does, the last filter applied stays on the view.
+                ' the loop. If none does, the filter is cleared again.
                 If dtTable.Columns(i).DataType.Equals(GetType(String)) Then
                     ' Apostrophes are doubled so the text stays inside the quoted RowFilter
                     ' literal. For example, it's becomes it''s.
@@ -451,6 +451,7 @@ Public Class M_NTFS_SubCategory
                         Exit For
                     End If
                 End If
+                If i = dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = ""
             Next
         Else 'On selection of details tabs
             txtSubCategoryCode.Focus()
