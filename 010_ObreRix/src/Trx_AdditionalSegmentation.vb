@@ -515,9 +515,10 @@ Public Class Trx_AdditionalSegmentation
                 Exit Sub
             End If
             dtTable = Me.dgvSummary.dgvData.DataSource
+            Dim sRowFilter As String = dtTable.DefaultView.RowFilter
             ' Skips the first and last columns. Each string column in turn replaces the RowFilter,
             ' and the loop stops at the first column with MaxLength > 0 whose filter leaves rows.
-            ' If none leave rows, the filter from the last string column tried stays on the view.
+            ' If none leave rows, the filter set before the loop is put back.
             For iCount = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns.Item(iCount).DataType.Equals(GetType(String)) Then
                     ' Single quotes are doubled so the filter text stays inside the RowFilter
@@ -534,6 +535,7 @@ Public Class Trx_AdditionalSegmentation
                     End If
                 End If
             Next
+            If iCount > dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = sRowFilter
         Else
             Me.cboInvestingCo.Focus()
             mblnDirty = Modified.No
