@@ -226,9 +226,10 @@ Partial Public Class Trx_CashFlowStatement
 
             dtTable = CType(dgvSummary.dgvData.DataSource, DataTable)
             Dim i As Integer
+            Dim sRowFilter As String = dtTable.DefaultView.RowFilter
             ' Columns from the second to the next-to-last are tried in turn. The first string
             ' column whose LIKE filter leaves any row becomes the filter the summary shows. If no
-            ' column matches, the view keeps the filter from the last string column tried.
+            ' column matches, the filter set before the loop is put back.
             For i = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns(i).DataType.Equals(GetType(String)) Then
                     ' Each pass replaces the RowFilter set by the one before. Doubling single
@@ -244,6 +245,7 @@ Partial Public Class Trx_CashFlowStatement
                     End If
                 End If
             Next
+            If i > dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = sRowFilter
         Else
             mblnDirty = FMergeBusiness.clsData.Modified.No
             cboPeriod.Focus()
