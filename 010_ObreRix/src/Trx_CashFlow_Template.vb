@@ -544,6 +544,7 @@ Public Class Trx_CashFlow_Template
                         Exit For
                     End If
                 End If
+                If intColumn = dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = ""
             Next
         Else
             Me.mblnDirty = Modified.No
