@@ -328,6 +328,7 @@ Partial Public Class Trx_JournalEntry
             ' An empty filter, or the ".........." placeholder, means no filter to reapply.
             If lFilter = "" Or lFilter = ".........." Then Exit Sub
             dtTable = dgvSummary.dgvData.DataSource
+            Dim sRowFilter As String = dtTable.DefaultView.RowFilter
             ' The first and last columns are skipped. With 6 columns, indexes 1 to 4 are tried.
             For index = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns(index).DataType.Equals(GetType(System.String)) Then
@@ -336,7 +337,7 @@ Partial Public Class Trx_JournalEntry
                     dtTable.DefaultView.RowFilter = "" & dtTable.Columns(index).ColumnName & " Like '%" & lFilter.Replace("'", "''") & "%'"
                 End If
                 ' The loop stops at the first column with MaxLength > 0 whose filter leaves at
-                ' least one row. If none does, the view keeps the last filter set.
+                ' least one row. If none does, the filter set before the loop is put back.
                 If dtTable.Columns(index).MaxLength > 0 Then
                     If dtTable.DefaultView.Count > 0 Then
                         dgvSummary.dgvData.DataSource = dtTable
@@ -344,6 +345,7 @@ Partial Public Class Trx_JournalEntry
                     End If
                 End If
             Next
+            If index > dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = sRowFilter
         Else
             cboInvestingCo.Focus()
             mblnDirty = Modified.No
