@@ -530,8 +530,8 @@ Public Class Trx_JournalEntry_Template
             ' Columns 1 to Count-2 are tried, so the first and last columns are never searched.
             ' RowFilter is replaced on each pass, so only one column filters at a time. The loop
             ' stops at the first column with a positive MaxLength whose filter leaves rows;
-            ' non-string columns have MaxLength -1. If no column matches, the last string column's
-            ' filter stays applied.
+            ' non-string columns have MaxLength -1. If no column matches, the view is left
+            ' unfiltered.
             For iCount As Integer = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns(iCount).DataType.Equals(GetType(String)) Then
                     ' Quotes are doubled for the filter syntax, e.g. a'b becomes Like '%a''b%'.
@@ -544,6 +544,7 @@ Public Class Trx_JournalEntry_Template
                         Exit For
                     End If
                 End If
+                If iCount = dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = ""
             Next
 
         Else
