@@ -895,6 +895,7 @@ Public Class Trx_MIAsscociatesSchedule
                 Exit Sub
             Else
                 dtTable = CType(dgvSummary.dgvData.DataSource, DataTable)
+                Dim sRowFilter As String = dtTable.DefaultView.RowFilter
                 ' This scans columns 1 to Count - 2, skipping the first and last column. Each
                 ' string column replaces the row filter in turn, and the loop stops at the first
                 ' column whose filter matches at least one row.
@@ -912,6 +913,7 @@ Public Class Trx_MIAsscociatesSchedule
                     End If
 
                 Next
+                If iColIndex > dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = sRowFilter
 
             End If
 
