@@ -418,6 +418,7 @@ Public Class Trx_Budget_JEntry_Template
                         Exit For
                     End If
                 End If
+                If i = dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = ""
             Next
         Else
             Me.txtCode.Focus()
