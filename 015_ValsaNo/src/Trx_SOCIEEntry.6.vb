@@ -170,6 +170,7 @@ Partial Public Class Trx_SOCIEEntry
             If lFilter = "" Or lFilter = ".........." Then Exit Sub
 
             dtTable = CType(dgvSummary.dgvData.DataSource, DataTable)
+            Dim sRowFilter As String = dtTable.DefaultView.RowFilter
             ' The first and last columns are skipped. The row filter is overwritten for each
             ' string column, and the first column with MaxLength > 0 whose filter leaves rows ends
             ' the search.
@@ -183,6 +184,7 @@ Partial Public Class Trx_SOCIEEntry
                         Exit For
                     End If
                 End If
+                If ii = dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = sRowFilter
             Next
         Else
             mblnDirty = clsData.Modified.No
