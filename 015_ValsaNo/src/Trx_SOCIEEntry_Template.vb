@@ -714,6 +714,7 @@ Public Class Trx_SOCIEEntry_Template
                     End If
                 End If
             Next
+            If intI > dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = ""
         Else
             mblnDirty = clsData.Modified.NoForm
             txtCode.Focus()
