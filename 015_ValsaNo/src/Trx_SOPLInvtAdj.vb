@@ -595,9 +595,10 @@ Public Class Trx_SOPLInvtAdj
                 Exit Sub
             End If
             dtTable = dgvSummary.dgvData.DataSource
+            Dim sRowFilter As String = dtTable.DefaultView.RowFilter
 
             ' The first and last columns are skipped. Each string column replaces the row filter
-            ' in turn.
+            ' in turn; if none qualifies, the period filter from before the loop is put back.
             For i = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns(i).DataType.Equals(GetType(System.String)) Then
                     ' Quotes are doubled for the RowFilter literal, so A'B becomes Like '%A''B%'.
@@ -614,6 +615,7 @@ Public Class Trx_SOPLInvtAdj
                 End If
 
             Next
+            If i > dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = sRowFilter
 
 
         Else
