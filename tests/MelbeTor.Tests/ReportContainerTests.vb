@@ -78,6 +78,18 @@ Public Class ReportContainerTests
     End Sub
 
     <Fact>
+    Public Sub ExecuteExcel_WritesTheFileAndReportsSuccess()
+        Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        IO.Directory.CreateDirectory(folder)
+        Try
+            Assert.True(New clsReportView().gf_ExecuteExcel(True, New ReportViewer, TrialBalance(), "Trial Balance", "dsTB", "Rpt_TrialBalance.rdlc", "Group Co", "Dec 2026", folder, "Group Co"))
+            Assert.Contains("B200", IO.File.ReadAllText(IO.Path.Combine(folder, "Group Co.xls")))
+        Finally
+            IO.Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ResourceStrings_AreFoundWithoutRegardToCase_AndMissingKeysShowTheirName()
         Rpt_Container.resourcesString.InitializeResources()
 
