@@ -1908,8 +1908,9 @@ Public Class clsTrxBudget_JEntry
                 If Not sFinReverseCode = "" Then
                     'Validate And Delete For Auto Reversal Entry
                     If bIsDelete = True Then
-                        If gf_ValidateYLRecord(Nothing, sFinReverseCode, False, dtNextDate, True, strErr) = False Then
+                        If gf_ValidateYLRecord(Nothing, sFinReverseCode, True, dtNextDate, True, strErr) = False Then
                             gclsError.gf_ErrorHandler(strErr, , , True)
+                            FMergeBusiness.clsConnection.gf_RollbackTrans()
                             Return False
                         End If
                     End If
