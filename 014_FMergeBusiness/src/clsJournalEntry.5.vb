@@ -170,7 +170,7 @@ Partial Public Class clsJournalEntry
                     If bIsDelete = True Then
                         ' On delete the reversal entry is validated first. A failure message comes
                         ' back in sValue, is shown, and the transaction is rolled back.
-                        If gf_ValidateYLRecord(Nothing, sFinReverseCode, False, dtNextDate, True, sValue) = False Then
+                        If gf_ValidateYLRecord(Nothing, sFinReverseCode, True, dtNextDate, True, sValue) = False Then
                             gclsError.gf_ErrorHandler(sValue, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
                             clsConnection.gf_RollbackTrans()
                             gf_DeleteRecord = False
