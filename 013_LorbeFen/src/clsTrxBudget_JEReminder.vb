@@ -300,8 +300,9 @@ Public Class clsTrxBudget_JEReminder
                     Next
                 End If
             End If
+            Return True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Function
