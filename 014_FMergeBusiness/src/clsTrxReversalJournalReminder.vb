@@ -328,7 +328,9 @@ Public Class clsTrxReversalJournalReminder
                     End With
                 End If
             End With
+            Return True
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
