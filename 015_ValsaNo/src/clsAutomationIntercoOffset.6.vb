@@ -82,8 +82,6 @@ Partial Public Class clsAutomationIntercoOffset
             Else
                 Dim strFileName As String = sExportFileName
                 strFileName = System.Text.RegularExpressions.Regex.Replace(strFileName, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-                ' Strip ".xlsx" before ".xls"; in the other order "Report.xlsx" would become
-                ' "Reportx" instead of "Report".
                 strFileName = System.Text.RegularExpressions.Regex.Replace(strFileName, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 sExportFileName = strFileName
             End If

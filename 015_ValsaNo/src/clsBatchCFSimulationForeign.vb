@@ -830,8 +830,8 @@ ExitFunc:
             Else
 
                 Dim strStringName As String = sLocationFile
-                ' ".xlsx" is stripped before ".xls". In the other order, "Report.xlsx" would
-                ' become "Reportx". Case is ignored, so "Report.XLS" gives "Report".
+                ' Both patterns match only at the end of the name. Case is ignored, so "Report.XLS"
+                ' gives "Report".
                 strStringName = Regex.Replace(strStringName, "\.xlsx$", "", RegexOptions.IgnoreCase)
                 strStringName = Regex.Replace(strStringName, "\.xls$", "", RegexOptions.IgnoreCase)
                 sLocationFile = strStringName

@@ -87,8 +87,6 @@ Partial Public Class clsBatchCashFlowExtra
             Else
                 Dim strTmp As String
                 strTmp = sSheetName
-                ' ".xlsx" must be stripped before ".xls". Otherwise "Book.xlsx" would lose ".xls"
-                ' and become "Bookx" instead of "Book".
                 strTmp = Regex.Replace(strTmp, "\.xlsx$", "", RegexOptions.IgnoreCase)
                 strTmp = Regex.Replace(strTmp, "\.xls$", "", RegexOptions.IgnoreCase)
                 sSheetName = strTmp

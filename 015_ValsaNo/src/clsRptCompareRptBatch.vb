@@ -864,9 +864,8 @@ Public Class clsRptCompareRptBatch : Inherits clsData
             Else
                 'Remove .xls extension if exists
                 Dim newFileName As String = strFileName
-                ' The longer ".xlsx" is removed before ".xls"; in the other order "Budget.xlsx"
-                ' would become "Budgetx". The name is kept without an extension because ".xls" is
-                ' appended when the file is checked and opened.
+                ' The name is kept without an extension because ".xls" is appended when the file is
+                ' checked and opened.
                 newFileName = Regex.Replace(newFileName, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 newFileName = Regex.Replace(newFileName, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 strFileName = newFileName

@@ -594,9 +594,8 @@ Public Class clsRptCompareVarRptBatch
             Else
                 Dim sExcelFNme As String
                 sExcelFNme = strFileName
-                ' ".xlsx" is removed before ".xls". Otherwise "Report.xlsx" would become
-                ' "Reportx". Both patterns match only at the end of the name, ignoring case, so
-                ' "Report.XLS" becomes "Report".
+                ' Both patterns match only at the end of the name, ignoring case, so "Report.XLS"
+                ' becomes "Report".
                 sExcelFNme = System.Text.RegularExpressions.Regex.Replace(sExcelFNme, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 sExcelFNme = System.Text.RegularExpressions.Regex.Replace(sExcelFNme, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 strFileName = sExcelFNme

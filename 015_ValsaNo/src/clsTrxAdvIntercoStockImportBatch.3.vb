@@ -75,8 +75,6 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                 strFileName = "Inventory Template_" & pclsBatchRptAdvIntercoDetails.gf_RetrieveEntityShortName(sEntityCode) & "_" & CurrentYear & "_" & pclsCommonUseCode.gf_RetriveExportSelectedFiscalPeriod(cboPeriod)
             Else
                 sTempName = strFileName
-                ' Strip ".xlsx" before ".xls", otherwise "Book.xlsx" would lose ".xls" first and
-                ' leave "Bookx".
                 sTempName = System.Text.RegularExpressions.Regex.Replace(sTempName, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 sTempName = System.Text.RegularExpressions.Regex.Replace(sTempName, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 strFileName = sTempName

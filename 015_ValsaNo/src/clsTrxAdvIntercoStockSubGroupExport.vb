@@ -265,8 +265,6 @@ Public Class clsTrxAdvIntercoStockSubGroupExport
             If strFileName = "" Then
                 strFileName = "Inventory Template_G_" & GroupName & "_" & CurrentYear & "_" & pclsCommonUseCode.gf_RetriveExportSelectedFiscalPeriod(cboPeriod)
             Else
-                ' ".xlsx" is removed before ".xls". In the other order "Book.xlsx" would lose
-                ' ".xls" first and leave "Bookx".
                 strFileName = Regex.Replace(strFileName, "\.xlsx$", "", RegexOptions.IgnoreCase)
                 strFileName = Regex.Replace(strFileName, "\.xls$", "", RegexOptions.IgnoreCase)
             End If

@@ -241,8 +241,6 @@ Public Class clsTrxCFSubGroupAcqDispExport
                 strFileName = "CF Sub-group Info AcqDisp_" & cboGroup.Text.Trim & "_" & clsData.CurrentYear & "_" & pclsCommonUseCode.gf_RetriveExportSelectedFiscalPeriod(cboPeriod)
             Else
                 Dim sPattern As String = strFileName
-                ' ".xlsx" must be stripped before ".xls". In the other order "Plan.xlsx" would
-                ' become "Planx".
                 sPattern = Regex.Replace(sPattern, "\.xlsx$", "", RegexOptions.IgnoreCase)
 
                 'ValidateInput if  .xls into file

@@ -285,8 +285,6 @@ Public Class clsTrxCashFlowSubGroupForexExport
                 strFileName = "CF Sub-group Info Forex_" & cboGroup.Text.Trim & "_" & CurrentYear & "_" & pclsCommonUseCode.gf_RetriveExportSelectedFiscalPeriod(cboPeriod)
             Else
                 sFile = strFileName
-                ' ".xlsx" is stripped before ".xls". In the other order, "Budget.xlsx" would
-                ' become "Budgetx".
                 sFile = Text.RegularExpressions.Regex.Replace(sFile, "\.xlsx$", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
                 sFile = Text.RegularExpressions.Regex.Replace(sFile, "\.xls$", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
                 strFileName = sFile

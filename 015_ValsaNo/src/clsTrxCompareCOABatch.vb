@@ -1326,8 +1326,6 @@ Public Class clsTrxCompareCOABatch
                 lShortFilename = "Comparison COA Mapping - " & strEntityShortDesc & " - " & cboVersion.Text & "_" & CurrentYear & "_" & CurrentPeriod
                 strFileName = "Comparison COA Mapping - " & strEntityShortDesc & " - " & cboVersion.Text & "_" & CurrentYear & "_" & CurrentPeriod
             Else
-                ' ".xlsx" is removed before ".xls". In the other order, "Map.xlsx" would become
-                ' "Mapx".
                 lShortFilename = Regex.Replace(strFileName, "\.xlsx$", "", RegexOptions.IgnoreCase)
                 lShortFilename = Regex.Replace(lShortFilename, "\.xls$", "", RegexOptions.IgnoreCase)
                 strFileName = lShortFilename

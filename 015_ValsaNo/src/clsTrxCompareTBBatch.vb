@@ -1385,8 +1385,6 @@ Public Class clsTrxCompareTBBatch
                 strFileName = "Comparison TB - " & strEntityCodeShortDesc & " - " & cboVersion.Text & "_" & clsData.CurrentYear & "_" & clsData.CurrentPeriod
             Else
                 strFileName = strFileName
-                ' ".xlsx" must be removed before ".xls". The other order would leave a trailing
-                ' "x".
                 strFileName = System.Text.RegularExpressions.Regex.Replace(strFileName, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 strFileName = System.Text.RegularExpressions.Regex.Replace(strFileName, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 strFileName = strFileName

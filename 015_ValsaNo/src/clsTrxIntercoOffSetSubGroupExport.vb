@@ -327,9 +327,7 @@ Public Class clsTrxIntercoOffSetSubGroupExport
                 sImportFileName = ("Interco BalTrnx Template_G" & "_" & GroupName & "_" & CurrentYear & "_" & pclsCommonUseCode.gf_RetriveExportSelectedFiscalPeriod(cboPeriod))
             Else
                 Dim sfName As String = sImportFileName
-                ' ".xlsx" has to be stripped before ".xls". In the other order "Book.xlsx"
-                ' would become "Bookx" instead of "Book". The extension is stripped because
-                ' ".xls" is appended to every path below.
+                ' The extension is stripped because ".xls" is appended to every path below.
                 sfName = Regex.Replace(sfName, "\.xlsx$", "", RegexOptions.IgnoreCase)
                 sfName = Regex.Replace(sfName, "\.xls$", "", RegexOptions.IgnoreCase)
                 sImportFileName = sfName

@@ -629,9 +629,8 @@ Public Class clsTrxRJESpecifyBalBatch
             If strFileName = "" Then
                 strFileName = "RJE_SpecifyBal" & " - " & strDirectory & " - " & CurrentYear & "_" & pclsCommonUseCode.gf_RetriveExportSelectedFiscalPeriod(cboPeriod)
             Else
-                ' ".xlsx" must be stripped before ".xls". In the other order "Name.xlsx" would
-                ' become "Namex". The extension is removed because ".xls" is appended when the
-                ' rendered file is opened below.
+                ' The extension is removed because ".xls" is appended when the rendered file is
+                ' opened below.
                 strFileName = Regex.Replace(strFileName, "\.xlsx$", "", RegexOptions.IgnoreCase)    'Ensure xlsx file can be handled by this function
                 strFileName = Regex.Replace(strFileName, "\.xls$", "", RegexOptions.IgnoreCase)    'Ensure xls file can be handled by this function
             End If

@@ -144,9 +144,8 @@ Partial Public Class clsAutomationAdvInterCoStock
             Else
                 Dim temp As String
                 temp = strDesFileName
-                ' The longer extension is removed first; removing ".xls" first would leave a
-                ' trailing "x" from ".xlsx". For example, "Stock.XLSX" becomes "Stock" and is then
-                ' checked and saved as folder\Stock.xls.
+                ' Each extension is removed only at the end of the name. For example, "Stock.XLSX"
+                ' becomes "Stock" and is then checked and saved as folder\Stock.xls.
                 temp = Regex.Replace(temp, "\.xlsx$", "", RegexOptions.IgnoreCase)
                 temp = Regex.Replace(temp, "\.xls$", "", RegexOptions.IgnoreCase)
                 strDesFileName = temp

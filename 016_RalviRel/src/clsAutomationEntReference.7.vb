@@ -39,8 +39,7 @@ Partial Public Class clsAutomationEntReference
             If lFileName = "" Then
                 lFileName = "Reference Entity template_" & GroupName()
             Else
-                ' The .xlsx pattern must be stripped before .xls. In the other order "Report.xlsx"
-                ' would become "Reportx"; in this order it becomes "Report".
+                ' Both patterns match only at the end of the name, so "Report.xlsx" becomes "Report".
                 lFileName = System.Text.RegularExpressions.Regex.Replace(lFileName, "\.xlsx$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                 lFileName = System.Text.RegularExpressions.Regex.Replace(lFileName, "\.xls$", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             End If
