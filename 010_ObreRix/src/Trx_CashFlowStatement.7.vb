@@ -80,7 +80,9 @@ Partial Public Class Trx_CashFlowStatement
                             Me.BringToFront()
                             Me.Refresh()
                         Catch ex As Exception
-                            Thread.ResetAbort()
+                            If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                                Thread.ResetAbort()
+                            End If
                             Thread.Sleep(1000)
                             ' Catch turns the loading circle off itself, so the indicator stops
                             ' even on the exception path.
@@ -151,7 +153,9 @@ Partial Public Class Trx_CashFlowStatement
                             Me.BringToFront()
                             Me.Refresh()
                         Catch ex As Exception
-                            Thread.ResetAbort()
+                            If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                                Thread.ResetAbort()
+                            End If
                             Thread.Sleep(1000)
                             SplashFrom.LoadingCircle1.Active = False
                             Me.Enabled = True
@@ -229,7 +233,9 @@ Partial Public Class Trx_CashFlowStatement
                             Me.BringToFront()
                             Me.Refresh()
                         Catch ex As Exception
-                            Thread.ResetAbort()
+                            If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                                Thread.ResetAbort()
+                            End If
                             Thread.Sleep(1000)
                             SplashFrom.LoadingCircle1.Active = False
                             Me.Enabled = True
@@ -296,7 +302,9 @@ Partial Public Class Trx_CashFlowStatement
                             Me.BringToFront()
                             Me.Refresh()
                         Catch ex As Exception
-                            Thread.ResetAbort()
+                            If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                                Thread.ResetAbort()
+                            End If
                             Thread.Sleep(1000)
                             SplashFrom.LoadingCircle1.Active = False
                             Me.Enabled = True

@@ -193,7 +193,9 @@ Partial Public Class Trx_Interco
                             Me.BringToFront()
                             Me.Refresh()
                         Catch ex As System.Exception
-                            Threading.Thread.ResetAbort()
+                            If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                                Threading.Thread.ResetAbort()
+                            End If
                             Threading.Thread.Sleep(1000)
                             SplashFrom.LoadingCircle1.Active = False
                             Me.Enabled = True
