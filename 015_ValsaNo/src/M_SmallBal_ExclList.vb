@@ -598,7 +598,9 @@ Public Class M_SmallBal_ExclList
 
 
                 Catch ex As Exception
-                    System.Threading.Thread.ResetAbort()
+                    If (System.Threading.Thread.CurrentThread.ThreadState And System.Threading.ThreadState.AbortRequested) <> 0 Then
+                        System.Threading.Thread.ResetAbort()
+                    End If
 
                     'Sleep 1 Second
                     System.Threading.Thread.Sleep(1000)

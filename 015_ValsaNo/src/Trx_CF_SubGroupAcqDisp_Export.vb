@@ -110,7 +110,9 @@ Public Class Trx_CF_SubGroupAcqDisp_Export
             Me.Refresh()
 
         Catch ex As Exception
-            Threading.Thread.ResetAbort()
+            If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Threading.Thread.ResetAbort()
+            End If
             Threading.Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True

@@ -44,7 +44,9 @@ Partial Public Class Trx_CashFlow_Extra_Entry
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
-            System.Threading.Thread.ResetAbort()
+            If (System.Threading.Thread.CurrentThread.ThreadState And System.Threading.ThreadState.AbortRequested) <> 0 Then
+                System.Threading.Thread.ResetAbort()
+            End If
             System.Threading.Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True

@@ -834,7 +834,9 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
             Me.Refresh()
 
         Catch ex As Exception
-            Thread.ResetAbort()
+            If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Thread.ResetAbort()
+            End If
             Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True

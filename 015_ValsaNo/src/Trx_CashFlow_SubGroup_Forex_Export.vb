@@ -129,7 +129,9 @@ Public Class Trx_CashFlow_SubGroup_Forex_Export
         Catch ex As Exception
 
             'Added in v3.1.14
-            System.Threading.Thread.ResetAbort()
+            If (System.Threading.Thread.CurrentThread.ThreadState And System.Threading.ThreadState.AbortRequested) <> 0 Then
+                System.Threading.Thread.ResetAbort()
+            End If
             Threading.Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
 

@@ -141,7 +141,9 @@ Public Class Trx_Compare_DeleteCOA_Batch
         Catch ex As Exception
             Me.Cursor = Cursors.Default
             GlobalModule.SplashFrom.LoadingCircle1.Active = False
-            Thread.ResetAbort()
+            If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Thread.ResetAbort()
+            End If
             Thread.Sleep(1000)
             GlobalModule.SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True

@@ -195,7 +195,9 @@ Public Class Trx_Compare_DeleteJr_Batch
             Me.Refresh()
         Catch Ex As Exception
 
-            Threading.Thread.ResetAbort()
+            If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Threading.Thread.ResetAbort()
+            End If
 
             'Wait for 1 sec
             Threading.Thread.Sleep(1000)

@@ -237,7 +237,9 @@ Public Class Trx_Compare_DeleteTB_Batch
 
 
         Catch ex As Exception
-            Thread.ResetAbort()
+            If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Thread.ResetAbort()
+            End If
             Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True

@@ -161,7 +161,9 @@ Public Class Trx_Interco_OffSet_SubGroupExport
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
-            Thread.ResetAbort()
+            If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Thread.ResetAbort()
+            End If
 
             'Used to Unlock and refresh the form.
             Thread.Sleep(1000) 'Need one second to allow for frmActiveStatus shutdown.

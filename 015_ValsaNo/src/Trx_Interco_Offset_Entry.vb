@@ -686,7 +686,9 @@ Public Class Trx_Interco_Offset_Entry
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
-            Threading.Thread.ResetAbort()
+            If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Threading.Thread.ResetAbort()
+            End If
             Threading.Thread.Sleep(1000)
             GlobalModule.SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True

@@ -365,7 +365,9 @@ Public Class Trx_RJE_Batch
             Me.Refresh()
             Exit Sub
         Catch exp As Exception
-            System.Threading.Thread.ResetAbort()
+            If (System.Threading.Thread.CurrentThread.ThreadState And System.Threading.ThreadState.AbortRequested) <> 0 Then
+                System.Threading.Thread.ResetAbort()
+            End If
             System.Threading.Thread.Sleep(1000)
             GlobalModule.SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True

@@ -436,7 +436,9 @@ Public Class Trx_SOPLInvtAdj_Batch
             Me.Refresh()
         Catch ex As Exception
             '-----Using Aborting Process----
-            System.Threading.Thread.ResetAbort()
+            If (System.Threading.Thread.CurrentThread.ThreadState And System.Threading.ThreadState.AbortRequested) <> 0 Then
+                System.Threading.Thread.ResetAbort()
+            End If
             ' Delay to make sure frmProcessing able to finish closing
             System.Threading.Thread.Sleep(1000)
 

@@ -419,7 +419,9 @@ Public Class Trx_SmallBalEli_Batch
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
-            System.Threading.Thread.ResetAbort()
+            If (System.Threading.Thread.CurrentThread.ThreadState And System.Threading.ThreadState.AbortRequested) <> 0 Then
+                System.Threading.Thread.ResetAbort()
+            End If
             System.Threading.Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True

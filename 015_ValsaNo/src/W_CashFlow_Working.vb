@@ -75,7 +75,9 @@ Partial Public Class W_CashFlow_Working
                     Me.Refresh()
 
                 Catch ex As Exception
-                    Threading.Thread.ResetAbort()
+                    If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                        Threading.Thread.ResetAbort()
+                    End If
                     Threading.Thread.Sleep(1000)
                     SplashFrom.LoadingCircle1.Active = False
                     Me.Enabled = True

@@ -165,7 +165,9 @@ Public Class W_OCIAssociateForex
             dgResult.Enabled = False
             Thread.Sleep(1000)
         Catch ex As Exception
-            ResetAbort()
+            If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                ResetAbort()
+            End If
             Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
         Finally
