@@ -79,7 +79,9 @@ Public Class Trx_Automation_COA
             Me.BringToFront()
             Me.Refresh()
         Catch ex As System.Exception
-            Threading.Thread.ResetAbort()
+            If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Threading.Thread.ResetAbort()
+            End If
             Threading.Thread.Sleep(1000)
             Me.Enabled = True
             Me.BringToFront()

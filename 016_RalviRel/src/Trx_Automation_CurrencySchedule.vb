@@ -171,7 +171,9 @@ Public Class Trx_Automation_CurrencySchedule
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
-            Threading.Thread.ResetAbort()
+            If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Threading.Thread.ResetAbort()
+            End If
             System.Threading.Thread.Sleep(1000)
             Me.Enabled = True
             Me.BringToFront()

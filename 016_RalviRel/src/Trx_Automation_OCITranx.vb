@@ -93,7 +93,9 @@ Public Class Trx_Automation_OCITranx
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
-            Thread.ResetAbort()
+            If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Thread.ResetAbort()
+            End If
             Thread.Sleep(1000)
             Me.Enabled = True
             Me.BringToFront()

@@ -71,7 +71,9 @@ Public Class Trx_Automation_XBRLOCI
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
-            Threading.Thread.ResetAbort()
+            If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Threading.Thread.ResetAbort()
+            End If
             Threading.Thread.Sleep(1000)
             Me.Enabled = True
             Me.BringToFront()

@@ -470,7 +470,9 @@ Public Class Trx_ConvertingRule_Batch
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
-            Thread.ResetAbort()
+            If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Thread.ResetAbort()
+            End If
             Thread.Sleep(1000)
 
             SplashFrom.LoadingCircle1.Active = False

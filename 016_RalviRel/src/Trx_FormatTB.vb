@@ -534,7 +534,9 @@ Public Class Trx_FormatTB
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
-            Threading.Thread.ResetAbort()
+            If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Threading.Thread.ResetAbort()
+            End If
             System.Threading.Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True

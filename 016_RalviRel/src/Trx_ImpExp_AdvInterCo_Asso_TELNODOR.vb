@@ -136,7 +136,9 @@ Public Class Trx_ImpExp_AdvInterCo_Asso_TELNODOR
         Catch ex As Exception
             ' Exceptions end here without a message. The Finally block still restores the cursor
             ' and re-enables the form.
-            Threading.Thread.ResetAbort()
+            If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Threading.Thread.ResetAbort()
+            End If
             Threading.Thread.Sleep(1000)
             Me.Enabled = True
             Me.BringToFront()
