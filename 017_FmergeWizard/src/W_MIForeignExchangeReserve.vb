@@ -285,7 +285,9 @@ Public Class W_MIForeignExchangeReserve
             End With
             System.Threading.Thread.Sleep(1000)
         Catch ex As Exception
-            System.Threading.Thread.ResetAbort()
+            If (System.Threading.Thread.CurrentThread.ThreadState And System.Threading.ThreadState.AbortRequested) <> 0 Then
+                System.Threading.Thread.ResetAbort()
+            End If
             System.Threading.Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
         Finally

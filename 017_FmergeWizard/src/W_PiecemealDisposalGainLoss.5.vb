@@ -314,7 +314,9 @@ Partial Public Class W_PiecemealDisposalGainLoss
                     Me.Refresh()
                     'end stop the bacground thread
                 Catch ex As Exception
-                    System.Threading.Thread.ResetAbort()
+                    If (System.Threading.Thread.CurrentThread.ThreadState And System.Threading.ThreadState.AbortRequested) <> 0 Then
+                        System.Threading.Thread.ResetAbort()
+                    End If
                     System.Threading.Thread.Sleep(1000)
                     SplashFrom.LoadingCircle1.Active = False
                     Me.Enabled = True

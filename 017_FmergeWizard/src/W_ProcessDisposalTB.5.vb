@@ -128,7 +128,9 @@ Partial Public Class W_ProcessDisposalTB
         Catch ex As Exception
             gf_RollbackTrans()
             gclsError.gf_ErrorHandler("TBImportFailed", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
-            Threading.Thread.ResetAbort()
+            If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Threading.Thread.ResetAbort()
+            End If
             Threading.Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
         Finally

@@ -150,7 +150,9 @@ Partial Class W_ProcessOBTB
             Catch ex As Exception
                 clsConnection.gf_RollbackTrans()
                 gclsError.gf_ErrorHandler("TBImportFailed", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
-                Thread.ResetAbort()
+                If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                    Thread.ResetAbort()
+                End If
                 Thread.Sleep(1000)
                 SplashFrom.LoadingCircle1.Active = False
             End Try

@@ -158,7 +158,9 @@ Partial Public Class W_ProcessTB
             Catch ex As Exception
                 clsConnection.gf_RollbackTrans()
                 gclsError.gf_ErrorHandler("TBImportFailed", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
-                Thread.ResetAbort()
+                If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                    Thread.ResetAbort()
+                End If
                 Thread.Sleep(1000)
                 SplashFrom.LoadingCircle1.Active = False
             Finally
