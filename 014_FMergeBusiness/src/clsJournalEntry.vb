@@ -130,7 +130,7 @@ Partial Public Class clsJournalEntry
                 ' The code and description columns share one Tag, so either lookup resolves the
                 ' same account key.
                 .Columns(0).Tag = "Fin_COA_Code"
-                .Columns(0).Width = Len(.Columns(0).HeaderText)
+                .Columns(0).Width = Len(.Columns(0).HeaderText) * 10
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Description"
                 .Columns(1).Tag = "Fin_COA_Code"
