@@ -129,7 +129,7 @@ With dgDetailEntry
 	.Columns.Insert(0, New FMerge_DataGridViewEntry.LookupColumn)
 	.Columns.Item(0).HeaderText = "Account Code"
 	.Columns.Item(0).Tag = "Fin_COA_Code"
-	.Columns.Item(0).Width = Len(.Columns.Item(0).HeaderText)
+	.Columns.Item(0).Width = Len(.Columns.Item(0).HeaderText) * 10
 
 
 	.Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
