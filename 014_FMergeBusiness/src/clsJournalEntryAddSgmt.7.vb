@@ -334,8 +334,7 @@ Partial Public Class clsJournalEntryAddSgmt
                 .Columns.Insert(0, New DrateTix.FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(0).HeaderText = "Account Code"
                 .Columns(0).Tag = "Fin_COA_Code"
-                ' With no multiplier this width is only 12, the length of "Account Code".
-                .Columns(0).Width = Len(.Columns(0).HeaderText)
+                .Columns(0).Width = Len(.Columns(0).HeaderText) * 10
 
                 .Columns.Insert(1, New DrateTix.FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Description"
