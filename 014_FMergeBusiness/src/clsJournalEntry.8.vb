@@ -211,11 +211,8 @@ Partial Public Class clsJournalEntry
                                     row.Cells(1).Value = .Item("Chart")
                                     row.Cells(0).Tag = .Item("Fin_COA_Code")
                                     row.Cells(1).Tag = .Item("Fin_COA_Code")
-                                    ' False converts to 0 digits after the decimal point, so
-                                    ' amounts are shown rounded to whole units; for example,
-                                    ' 1234.56 shows as 1,235.
-                                    row.Cells(2).Value = FormatNumber(.Item("Debit"), False)
-                                    row.Cells(3).Value = FormatNumber(.Item("Credit"), False)
+                                    row.Cells(2).Value = FormatNumber(.Item("Debit"), True)
+                                    row.Cells(3).Value = FormatNumber(.Item("Credit"), True)
                                     ' This depends on chkIncludeSegment having been set from the
                                     ' template header above. When it is unchecked, the segment
                                     ' cells stay empty.
