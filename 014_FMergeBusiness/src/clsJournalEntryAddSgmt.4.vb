@@ -179,15 +179,14 @@ Partial Public Class clsJournalEntryAddSgmt
                                     ' Value shows the display code and description.
                                     dgvRow.Cells(0).Tag = .Item("Fin_COA_Code")
                                     dgvRow.Cells(1).Tag = .Item("Fin_COA_Code")
-                                    ' FormatNumber with False passes 0 as the decimal-digit count,
-                                    ' so amounts show as whole numbers; for example 1234.56 shows
-                                    ' as 1,235 under a comma-grouping locale. The rate in cell 4
-                                    ' is not formatted and keeps its full value.
-                                    dgvRow.Cells(2).Value = FormatNumber(.Item("Debit"), False)
-                                    dgvRow.Cells(3).Value = FormatNumber(.Item("Credit"), False)
+                                    ' Amounts keep their decimals, as saving reads them back from
+                                    ' these cells. The rate in cell 4 is not formatted and keeps its
+                                    ' full value.
+                                    dgvRow.Cells(2).Value = FormatNumber(.Item("Debit"), True)
+                                    dgvRow.Cells(3).Value = FormatNumber(.Item("Credit"), True)
                                     dgvRow.Cells(4).Value = IsDBNumberNull(.Item("Forex_Rate"))
-                                    dgvRow.Cells(5).Value = FormatNumber(.Item("Forex_Debit"), False)
-                                    dgvRow.Cells(6).Value = FormatNumber(.Item("Forex_Credit"), False)
+                                    dgvRow.Cells(5).Value = FormatNumber(.Item("Forex_Debit"), True)
+                                    dgvRow.Cells(6).Value = FormatNumber(.Item("Forex_Credit"), True)
 
                                     ' When segments are excluded, cells 7 to 9 are left empty.
                                     If chkIncludeSegment.Checked = True Then
@@ -388,11 +387,11 @@ Partial Public Class clsJournalEntryAddSgmt
                                     dgvRow.Cells(1).Value = .Item("Chart")
                                     dgvRow.Cells(0).Tag = .Item("Fin_COA_Code")
                                     dgvRow.Cells(1).Tag = .Item("Fin_COA_Code")
-                                    dgvRow.Cells(2).Value = FormatNumber(.Item("Debit"), False)
-                                    dgvRow.Cells(3).Value = FormatNumber(.Item("Credit"), False)
+                                    dgvRow.Cells(2).Value = FormatNumber(.Item("Debit"), True)
+                                    dgvRow.Cells(3).Value = FormatNumber(.Item("Credit"), True)
                                     dgvRow.Cells(4).Value = IsDBNumberNull(.Item("Forex_Rate"))
-                                    dgvRow.Cells(5).Value = FormatNumber(.Item("Forex_Debit"), False)
-                                    dgvRow.Cells(6).Value = FormatNumber(.Item("Forex_Credit"), False)
+                                    dgvRow.Cells(5).Value = FormatNumber(.Item("Forex_Debit"), True)
+                                    dgvRow.Cells(6).Value = FormatNumber(.Item("Forex_Credit"), True)
 
                                     ' chkIncludeSegment was set from the template header above, so
                                     ' this follows the template's own setting.
