@@ -156,8 +156,8 @@ Partial Public Class clsJournalEntryAddSgmt
                             drGridRow.Cells(1).Value = IsDBStrNull(drResult("Description"))
                             drGridRow.Cells(0).Tag = drResult("Fin_COA_Code")
                             drGridRow.Cells(1).Tag = drResult("Fin_COA_Code")
-                            drGridRow.Cells(2).Value = FormatNumber(drResult("Debit"), False)
-                            drGridRow.Cells(3).Value = FormatNumber(drResult("Credit"), False)
+                            drGridRow.Cells(2).Value = FormatNumber(drResult("Debit"), True)
+                            drGridRow.Cells(3).Value = FormatNumber(drResult("Credit"), True)
                             drGridRow.Cells(4).Value = IsDBStrNull(drResult("Ind"))
 
                             ' For cells 4 to 6 the Value is the display text and the Tag is
@@ -514,8 +514,8 @@ Partial Public Class clsJournalEntryAddSgmt
                             drGridRow.Cells(1).Value = IsDBStrNull(drResult("Description"))
                             drGridRow.Cells(0).Tag = drResult("Fin_COA_Code")
                             drGridRow.Cells(1).Tag = drResult("Fin_COA_Code")
-                            drGridRow.Cells(2).Value = FormatNumber(drResult("Debit"), False)
-                            drGridRow.Cells(3).Value = FormatNumber(drResult("Credit"), False)
+                            drGridRow.Cells(2).Value = FormatNumber(drResult("Debit"), True)
+                            drGridRow.Cells(3).Value = FormatNumber(drResult("Credit"), True)
                             drGridRow.Cells(4).Value = IsDBStrNull(drResult("Ind"))
 
                             drGridRow.Cells(4).Tag = IsDBStrNull(drResult("Fin_IndustriesCode"))
