@@ -100,7 +100,7 @@ Public Class clsJournalEntryAddSgmtTemplate
                 ' The account id lives in the cell Tag. Validation and saving read the Tag; the
                 ' Value only holds the displayed code.
                 .Columns(0).Tag = "Fin_COA_Code"
-                .Columns(0).Width = Len(dgDetailEntry.Columns(0).HeaderText)
+                .Columns(0).Width = Len(dgDetailEntry.Columns(0).HeaderText) * 10
 
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Description"
@@ -955,11 +955,11 @@ Public Class clsJournalEntryAddSgmtTemplate
                                     'Assign the value into a foreign concern
                                     dgDetailEntry.Rows(i).Cells(0).Tag = .Item("Fin_COA_Code")
                                     dgDetailEntry.Rows(i).Cells(1).Tag = .Item("Fin_COA_Code")
-                                    dgDetailEntry.Rows(i).Cells(2).Value = FormatNumber(.Item("Debit"), False)
-                                    dgDetailEntry.Rows(i).Cells(3).Value = FormatNumber(.Item("Credit"), False)
+                                    dgDetailEntry.Rows(i).Cells(2).Value = FormatNumber(.Item("Debit"), True)
+                                    dgDetailEntry.Rows(i).Cells(3).Value = FormatNumber(.Item("Credit"), True)
                                     dgDetailEntry.Rows(i).Cells(4).Value = IsDBNumberNull(.Item("Forex_Rate"))
-                                    dgDetailEntry.Rows(i).Cells(5).Value = FormatNumber(.Item("Forex_Debit"), False)
-                                    dgDetailEntry.Rows(i).Cells(6).Value = FormatNumber(.Item("Forex_Credit"), False)
+                                    dgDetailEntry.Rows(i).Cells(5).Value = FormatNumber(.Item("Forex_Debit"), True)
+                                    dgDetailEntry.Rows(i).Cells(6).Value = FormatNumber(.Item("Forex_Credit"), True)
                                     ' Segment cells are filled only when segments are included.
                                     ' Otherwise their tags stay Nothing.
                                     If chkIncludeSegment.Checked = True Then
