@@ -110,7 +110,7 @@ Public Class clsJournalEntryTemplate
                 ' The Tag names the key field for the lookup column. The same key goes on the
                 ' description column as well.
                 .Columns(0).Tag = "Fin_COA_Code"
-                .Columns(0).Width = Len(dgDetailEntry.Columns(0).HeaderText)
+                .Columns(0).Width = Len(dgDetailEntry.Columns(0).HeaderText) * 10
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Description"
                 .Columns(1).Tag = "Fin_COA_Code"
@@ -1135,8 +1135,8 @@ Public Class clsJournalEntryTemplate
                                     ' read; the Value shows the account code and description.
                                     dgRow.Cells(0).Tag = drDetails("Fin_COA_Code")
                                     dgRow.Cells(1).Tag = drDetails("Fin_COA_Code")
-                                    dgRow.Cells(2).Value = clsExtended.FormatNumber(drDetails.Item("Debit"), False)
-                                    dgRow.Cells(3).Value = clsExtended.FormatNumber(drDetails.Item("Credit"), False)
+                                    dgRow.Cells(2).Value = clsExtended.FormatNumber(drDetails.Item("Debit"), True)
+                                    dgRow.Cells(3).Value = clsExtended.FormatNumber(drDetails.Item("Credit"), True)
 
                                     ' Segment cells are filled only when the segment columns were
                                     ' created.
