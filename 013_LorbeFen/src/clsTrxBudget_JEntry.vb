@@ -151,9 +151,7 @@ Public Class clsTrxBudget_JEntry
                 .Columns.Insert(0, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(0).HeaderText = "Account Code"
                 .Columns(0).Tag = "Fin_COA_Code"
-                ' "Account Code" has 12 characters and the factor is 1, so this column gets a
-                ' width of 12.
-                .Columns(0).Width = Len(.Columns(0).HeaderText)
+                .Columns(0).Width = Len(.Columns(0).HeaderText) * 10
 
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Description"
@@ -393,6 +391,7 @@ Public Class clsTrxBudget_JEntry
                     Else
                         blnEnableControl = True
                         chkAutoReversal.Checked = False
+                        chkReclassType.Checked = False
                     End If
 
                     ptblDataList = Nothing
@@ -464,8 +463,8 @@ Public Class clsTrxBudget_JEntry
                             pdrRows.Cells(0).Tag = pdrDetails.Item("Fin_COA_Code")
                             pdrRows.Cells(1).Tag = pdrDetails.Item("Fin_COA_Code")
 
-                            pdrRows.Cells(2).Value = FMergeBusiness.clsExtended.FormatNumber(pdrDetails.Item("Debit"), False)
-                            pdrRows.Cells(3).Value = FMergeBusiness.clsExtended.FormatNumber(pdrDetails.Item("Credit"), False)
+                            pdrRows.Cells(2).Value = FMergeBusiness.clsExtended.FormatNumber(pdrDetails.Item("Debit"), True)
+                            pdrRows.Cells(3).Value = FMergeBusiness.clsExtended.FormatNumber(pdrDetails.Item("Credit"), True)
 
                             pdrRows.Cells(4).Value = FMergeBusiness.clsExtended.IsDBStrNull(pdrDetails.Item("Ind"))
                             pdrRows.Cells(4).Tag = FMergeBusiness.clsExtended.IsDBStrNull(pdrDetails.Item("Fin_IndustriesCode"))
@@ -2693,8 +2692,8 @@ Public Class clsTrxBudget_JEntry
                             pdrRows.Cells(0).Tag = pdrDetails.Item("Fin_COA_Code")
                             pdrRows.Cells(1).Tag = pdrDetails.Item("Fin_COA_Code")
 
-                            pdrRows.Cells(2).Value = FMergeBusiness.clsExtended.FormatNumber(pdrDetails.Item("Debit"), False)
-                            pdrRows.Cells(3).Value = FMergeBusiness.clsExtended.FormatNumber(pdrDetails.Item("Credit"), False)
+                            pdrRows.Cells(2).Value = FMergeBusiness.clsExtended.FormatNumber(pdrDetails.Item("Debit"), True)
+                            pdrRows.Cells(3).Value = FMergeBusiness.clsExtended.FormatNumber(pdrDetails.Item("Credit"), True)
 
                             pdrRows.Cells(4).Value = FMergeBusiness.clsExtended.IsDBStrNull(pdrDetails.Item("Ind"))
                             pdrRows.Cells(4).Tag = FMergeBusiness.clsExtended.IsDBStrNull(pdrDetails.Item("Fin_IndustriesCode"))
