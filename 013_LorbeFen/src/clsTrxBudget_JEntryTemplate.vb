@@ -107,7 +107,7 @@ Public Class clsTrxBudget_JEntryTemplate
                 ' Both account columns are tagged Fin_COA_Code; the segment columns below carry
                 ' their own key names.
                 .Columns(0).Tag = "Fin_COA_Code"
-                .Columns(0).Width = Len(dgDetailEntry.Columns(0).HeaderText)
+                .Columns(0).Width = Len(dgDetailEntry.Columns(0).HeaderText) * 10
 
                 .Columns.Insert(1, New DrateTix.FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Description"
@@ -1124,8 +1124,8 @@ Public Class clsTrxBudget_JEntryTemplate
                                     dgDetailEntry.Rows(iCount).Cells(0).Tag = .Item("Fin_COA_Code")
                                     dgDetailEntry.Rows(iCount).Cells(1).Tag = .Item("Fin_COA_Code")
 
-                                    dgDetailEntry.Rows(iCount).Cells(2).Value = clsExtended.FormatNumber(.Item("Debit"), False)
-                                    dgDetailEntry.Rows(iCount).Cells(3).Value = clsExtended.FormatNumber(.Item("Credit"), False)
+                                    dgDetailEntry.Rows(iCount).Cells(2).Value = clsExtended.FormatNumber(.Item("Debit"), True)
+                                    dgDetailEntry.Rows(iCount).Cells(3).Value = clsExtended.FormatNumber(.Item("Credit"), True)
 
                                     dgDetailEntry.Rows(iCount).Cells(4).Value = FMergeBusiness.clsExtended.IsDBStrNull(.Item("Ind"))
                                     ' Segment cells hold the description as Value and the key as
