@@ -109,7 +109,7 @@ Public Class clsTrxKeyFinancial_JEntryTemplate
                 ' Both account columns carry the same Tag, so the code column and the description
                 ' column refer to the same chart-of-accounts key.
                 .Columns(0).Tag = "Fin_COA_Code"
-                .Columns(0).Width = Len(dgDetailEntry.Columns(0).HeaderText)
+                .Columns(0).Width = Len(dgDetailEntry.Columns(0).HeaderText) * 10
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Description"
                 .Columns(1).Tag = "Fin_COA_Code"
@@ -867,8 +867,8 @@ Public Class clsTrxKeyFinancial_JEntryTemplate
                                 ' displayed code. Validation and saving read the Tag.
                                 dRows.Cells(0).Tag = drDetail("Fin_COA_Code")
                                 dRows.Cells(1).Tag = drDetail("Fin_COA_Code")
-                                dRows.Cells(2).Value = FormatNumber(drDetail("Debit"), False)
-                                dRows.Cells(3).Value = FormatNumber(drDetail("Credit"), False)
+                                dRows.Cells(2).Value = FormatNumber(drDetail("Debit"), True)
+                                dRows.Cells(3).Value = FormatNumber(drDetail("Credit"), True)
                                 dRows.Cells(4).Value = IsDBStrNull(drDetail("Ind"))
                                 dRows.Cells(4).Tag = IsDBStrNull(drDetail("Fin_IndustriesCode"))
                                 dRows.Cells(5).Value = IsDBStrNull(drDetail("DescLoc"))
