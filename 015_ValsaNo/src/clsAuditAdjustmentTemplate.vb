@@ -83,7 +83,7 @@ Public Class clsAuditAdjustmentTemplate
                 .Columns.Insert(0, New DrateTix.FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(0).HeaderText = "Account Code"
                 .Columns(0).Tag = "Fin_COA_Code"
-                .Columns(0).Width = Len(dgDetailEntry.Columns(0).HeaderText)
+                .Columns(0).Width = Len(dgDetailEntry.Columns(0).HeaderText) * 10
 
                 .Columns.Insert(1, New DrateTix.FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Description"
@@ -635,8 +635,8 @@ Public Class clsAuditAdjustmentTemplate
                                     ' visible text.
                                     dgvRow.Cells(0).Tag = .Item("Fin_COA_Code")
                                     dgvRow.Cells(1).Tag = .Item("Fin_COA_Code")
-                                    dgvRow.Cells(2).Value = clsExtended.FormatNumber(.Item("Debit"), False)
-                                    dgvRow.Cells(3).Value = clsExtended.FormatNumber(.Item("Credit"), False)
+                                    dgvRow.Cells(2).Value = clsExtended.FormatNumber(.Item("Debit"), True)
+                                    dgvRow.Cells(3).Value = clsExtended.FormatNumber(.Item("Credit"), True)
                                     dgvRow.Cells(4).Value = IsDBStrNull(.Item("Ind"))
                                     ' Segment Tags hold the stored codes as strings, or an empty
                                     ' string when null. The segment checks compare these strings
