@@ -267,7 +267,7 @@ Public Class M_NTFS_CategoryType
             ' leaves rows.
             For i As Integer = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns(i).DataType.Equals(GetType(String)) Then
-                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & lFilter & "%'"
+                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                 End If
                 If dtTable.Columns(i).MaxLength > 0 Then
                     If dtTable.DefaultView.Count > 0 Then

@@ -733,7 +733,7 @@ Public Class M_NTFS_ConversionSubCat
                     ' the condition from the column where the loop stops. For example, a filter
                     ' text of ab on column Description gives Description Like '%ab%'. Quotes in
                     ' the text are doubled so the expression stays valid, so a'b becomes 'a''b'.
-                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(iLoop).ColumnName & " Like '%" & lFilter.Replace("'", "''") & "%'"
+                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(iLoop).ColumnName & " Like '%" & lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                 End If
                 ' DataColumn.MaxLength is -1 unless a length was set, so a column without one
                 ' never ends the loop. Only such a column, once its filter leaves at least one

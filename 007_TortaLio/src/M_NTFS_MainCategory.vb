@@ -323,7 +323,7 @@ Public Class M_NTFS_MainCategory
                     If dtTable.Columns(i).DataType.Equals(GetType(String)) Then
                         ' Single quotes are doubled for the RowFilter expression syntax. O'Brien
                         ' becomes O''Brien.
-                        dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & Replace(lFilter, "'", "''") & "%'"
+                        dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & Replace(lFilter, "'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                     End If
                     If dtTable.Columns(i).MaxLength > 0 Then
                         If dtTable.DefaultView.Count > 0 Then

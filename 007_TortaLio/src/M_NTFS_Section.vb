@@ -264,7 +264,7 @@ Public Class M_NTFS_Section
                 If dtTable.Columns(i).DataType.Equals(GetType(System.String)) Then
                     ' Single quotes are doubled so a quote in the filter text cannot end the Like
                     ' pattern early.
-                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & Replace(lFilter, "'", "''") & "%'"
+                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & Replace(lFilter, "'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                 End If
 
 

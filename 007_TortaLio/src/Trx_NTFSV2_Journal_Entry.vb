@@ -689,7 +689,7 @@ Public Class Trx_NTFSV2_Journal_Entry
                     ' Quotes are doubled so the text stays one RowFilter literal. For example, a
                     ' filter of A'B becomes Like '%A''B%'.
                     dtTable.DefaultView.RowFilter = "" & dtTable.Columns(iLoop).ColumnName & _
-                                                     " Like '%" & lFilter.Replace("'", "''") & "%'"
+                                                     " Like '%" & lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                 End If
                 If dtTable.Columns(iLoop).MaxLength > 0 Then
                     If dtTable.DefaultView.Count > 0 Then

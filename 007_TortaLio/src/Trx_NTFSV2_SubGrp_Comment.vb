@@ -454,7 +454,7 @@ Public Class Trx_NTFSV2_SubGrp_Comment
                 If dtTable.Columns(i).DataType.Equals(GetType(System.String)) Then
                     ' Single quotes are doubled so the filter text stays a valid RowFilter string
                     ' literal.
-                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & lFilter.Replace("'", "''") & "%'"
+                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                 End If
                 If dtTable.Columns(i).MaxLength > 0 Then
                     If dtTable.DefaultView.Count > 0 Then

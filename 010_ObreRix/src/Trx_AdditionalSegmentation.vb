@@ -524,7 +524,7 @@ Public Class Trx_AdditionalSegmentation
                     ' Single quotes are doubled so the filter text stays inside the RowFilter
                     ' string literal.
                     dtTable.DefaultView.RowFilter = "" & dtTable.Columns.Item(iCount).ColumnName & " Like '%" & _
-                                                    Me.lFilter.Replace("'", "''") & "%'"
+                                                    Me.lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                 End If
                 If dtTable.Columns.Item(iCount).MaxLength > 0 Then
                     If dtTable.DefaultView.Count > 0 Then

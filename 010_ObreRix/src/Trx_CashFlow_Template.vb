@@ -536,7 +536,7 @@ Public Class Trx_CashFlow_Template
                 If dtTable.Columns.Item(intColumn).DataType.Equals(GetType(System.String)) Then
                     ' Single quotes are doubled so the filter text stays one RowFilter literal.
                     ' For example, Bank's becomes 'Bank''s' inside the expression.
-                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(intColumn).ColumnName & " Like '%" & Me.lFilter.Replace("'", "''") & "%'"
+                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(intColumn).ColumnName & " Like '%" & Me.lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                 End If
                 If dtTable.Columns(intColumn).MaxLength > 0 Then
                     If dtTable.DefaultView.Count > 0 Then

@@ -334,7 +334,7 @@ Partial Public Class Trx_JournalEntry
                 If dtTable.Columns(index).DataType.Equals(GetType(System.String)) Then
                     ' Each string column replaces the row filter rather than adding to it. Single
                     ' quotes are doubled so that the text stays inside the Like literal.
-                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(index).ColumnName & " Like '%" & lFilter.Replace("'", "''") & "%'"
+                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(index).ColumnName & " Like '%" & lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                 End If
                 ' The loop stops at the first column with MaxLength > 0 whose filter leaves at
                 ' least one row. If none does, the filter set before the loop is put back.

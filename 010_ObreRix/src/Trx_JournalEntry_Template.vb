@@ -535,7 +535,7 @@ Public Class Trx_JournalEntry_Template
             For iCount As Integer = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns(iCount).DataType.Equals(GetType(String)) Then
                     ' Quotes are doubled for the filter syntax, e.g. a'b becomes Like '%a''b%'.
-                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(iCount).ColumnName & " Like '%" + lFilter.Replace("'", "''") + "%'"
+                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(iCount).ColumnName & " Like '%" + lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") + "%'"
                 End If
 
                 If dtTable.Columns(iCount).MaxLength > 0 Then

@@ -903,7 +903,7 @@ Public Class Trx_MIAsscociatesSchedule
                     If dtTable.Columns.Item(iColIndex).DataType.Equals(GetType(System.String)) Then
                         ' Single quotes are doubled for the DataView filter syntax. For example,
                         ' A'B becomes 'A''B' inside the LIKE pattern.
-                        dtTable.DefaultView.RowFilter = "" + dtTable.Columns.Item(iColIndex).ColumnName + " Like '%" + lFilter.Replace("'", "''") + "%'"
+                        dtTable.DefaultView.RowFilter = "" + dtTable.Columns.Item(iColIndex).ColumnName + " Like '%" + lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") + "%'"
                     End If
                     If (dtTable.Columns.Item(iColIndex).MaxLength > 0) Then
                         If dtTable.DefaultView.Count > 0 Then

@@ -410,7 +410,7 @@ Public Class Trx_Budget_JEntry_Template
             ' row. Single quotes are doubled so the text stays one literal, e.g. a'b becomes a''b.
             For i As Integer = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns(i).DataType.Equals(GetType(System.String)) Then
-                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & lFilter.Replace("'", "''") & "%'"
+                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                 End If
                 If dtTable.Columns(i).MaxLength > 0 Then
                     If dtTable.DefaultView.Count > 0 Then

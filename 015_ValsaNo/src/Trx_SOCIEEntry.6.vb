@@ -176,7 +176,7 @@ Partial Public Class Trx_SOCIEEntry
             ' the search.
             For ii As Integer = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns(ii).DataType.Equals(GetType(System.String)) Then
-                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(ii).ColumnName & " Like '%" & lFilter & "%'"
+                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(ii).ColumnName & " Like '%" & lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                 End If
                 If dtTable.Columns(ii).MaxLength > 0 Then
                     If dtTable.DefaultView.Count > 0 Then

@@ -705,7 +705,7 @@ Public Class Trx_SOCIEEntry_Template
             Dim intI As Integer
             For intI = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns(intI).DataType.Equals(GetType(String)) Then
-                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(intI).ColumnName & " Like '%" & lFilter & "%'"
+                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(intI).ColumnName & " Like '%" & lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                 End If
                 If dtTable.Columns(intI).MaxLength > 0 Then
                     If dtTable.DefaultView.Count > 0 Then

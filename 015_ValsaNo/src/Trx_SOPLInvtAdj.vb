@@ -602,7 +602,7 @@ Public Class Trx_SOPLInvtAdj
             For i = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns(i).DataType.Equals(GetType(System.String)) Then
                     ' Quotes are doubled for the RowFilter literal, so A'B becomes Like '%A''B%'.
-                    dtTable.DefaultView.RowFilter = "" + dtTable.Columns(i).ColumnName + " Like '%" + lFilter.Replace("'", "''") + "%'"
+                    dtTable.DefaultView.RowFilter = "" + dtTable.Columns(i).ColumnName + " Like '%" + lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") + "%'"
                 End If
 
                 ' The search ends at the first column that has a MaxLength set while the current
