@@ -108,6 +108,8 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
                 .ReturnValue = "Notes_Main_Description"
             End With
 
+            gf_IntializeForm = True
+
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
             Exit Function
@@ -262,6 +264,7 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
+            gf_Validate = False
             Exit Function
         End Try
     End Function
@@ -326,6 +329,7 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
+            gf_Validate = False
             Exit Function
         End Try
     End Function
@@ -421,7 +425,7 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
         Dim sSql As String
 
         Try
-            ' Returns "" when no row matches or the query fails. Errors are not shown to the user.
+            ' Returns "" when no row matches. A failed query is passed on to the caller.
             gf_RetrieveExistingCode = ""
 
             dsNotesConvesionNotes = New DataSet
@@ -441,7 +445,7 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
             End With
         Catch ex As Exception
             gf_RetrieveExistingCode = ""
-            Exit Function
+            Throw
         End Try
 
     End Function

@@ -417,6 +417,7 @@ Public Class clsMNTFSTemplatePlan
 
         Catch oExcept As Exception
             gclsError.gf_ErrorHandler(oExcept)
+            gf_SaveRecord = False
         End Try
     End Function
 
@@ -542,6 +543,7 @@ Public Class clsMNTFSTemplatePlan
 
         Catch oExcept As Exception
             gf_RetrieveRecord = ""
+            Throw
         End Try
     End Function
 

@@ -65,6 +65,8 @@ Public Class clsMNotesCategoryType
                 .Columns("Description").Width = 250
 
             End With
+
+            gf_IntializeForm = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -212,6 +214,7 @@ Public Class clsMNotesCategoryType
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -320,6 +323,8 @@ Public Class clsMNotesCategoryType
 
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSPName, paramFinCatTypeCode, paramGroupCode, paramCode, paramDescription, paramLoginId, IIf(sFinCategoryTypeCode = "", paramNewCode, Nothing))
 
+            gf_SaveRecord = True
+
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
         End Try
@@ -327,7 +332,7 @@ Public Class clsMNotesCategoryType
 
     ''' <summary>
     ''' Returns the current Code for the key within the group. It returns an empty string when there
-    ''' is no row or an error occurs.
+    ''' is no row; an error is passed on to the caller.
     ''' </summary>
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
 
@@ -358,6 +363,7 @@ Public Class clsMNotesCategoryType
 
         Catch ex As Exception
             gf_RetrieveExistingCode = ""
+            Throw
         End Try
     End Function
 

@@ -82,6 +82,8 @@ Public Class clsMNotesMainCategory
                 .ReturnValue = "Description"
             End With
 
+            gf_IntializeForm = True
+
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -271,6 +273,7 @@ Public Class clsMNotesMainCategory
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
 
         End Try
     End Function
@@ -414,6 +417,7 @@ Public Class clsMNotesMainCategory
                                                                        spLoginID, _
                                                                        IIf(sFinMainCategoryCode = "", spFinancialCode, Nothing) _
                                                                        })
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -437,8 +441,8 @@ Public Class clsMNotesMainCategory
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            ' Stays empty when no row matches. The Catch below also returns an
-                            ' empty string, so callers then log an empty code.
+                            ' Stays empty when no row matches. The Catch below passes a failed
+                            ' query on to the caller.
                             strCode = .Rows(0).Item("Code")
                         End If
                     End With
@@ -446,7 +450,7 @@ Public Class clsMNotesMainCategory
             End With
             Return strCode
         Catch ex As Exception
-            Return ""
+            Throw
         End Try
     End Function
 

@@ -186,6 +186,7 @@ Public Class clsMNotesSection
             Exit Function
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
     Public Overloads Function gf_Validate(ByRef sFinNotesSectionCode As String) As Boolean
@@ -299,12 +300,14 @@ Public Class clsMNotesSection
             gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sStoredProcedureName, _
                                         sParameter1, sParameter2, sParameter4, sParameter5, sParameter6, IIf(sFinNotesSectionCode = "", sValue, Nothing))
 
+            gf_SaveRecord = True
+
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
     ''' <summary>
-    ''' Returns "" when no row matches or the query fails.
+    ''' Returns "" when no row matches. A failed query is passed on to the caller.
     ''' </summary>
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
         Try
@@ -337,6 +340,7 @@ Public Class clsMNotesSection
             dsFinCode = Nothing
         Catch ex As Exception
             gf_RetrieveExistingCode = ""
+            Throw
         End Try
     End Function
     Public Overloads Function gf_DeleteRecord(ByRef sFinNotesSectionCode As String, ByRef sFormName As String) As Boolean

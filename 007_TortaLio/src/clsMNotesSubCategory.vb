@@ -89,6 +89,8 @@ Public Class clsMNotesSubCategory
                 .ReturnValue = "Description"
             End With
 
+            gf_IntializeForm = True
+
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -264,6 +266,7 @@ Public Class clsMNotesSubCategory
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -284,7 +287,10 @@ Public Class clsMNotesSubCategory
 
             iCountValidated = 0
 
-            gf_Validate(sFinSubCategoryCode, iCountValidated)
+            If Not gf_Validate(sFinSubCategoryCode, iCountValidated) Then
+                gf_Validate = False
+                Exit Function
+            End If
             If iCountValidated > 0 Then
                 gclsError.gf_ErrorHandler("LevelThreeFour", MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
                 gf_Validate = False
@@ -428,7 +434,7 @@ Public Class clsMNotesSubCategory
     End Function
 
     ''' <summary>
-    ''' Returns the stored Code for a key, or "" when there is no row or any error occurs.
+    ''' Returns the stored Code for a key, or "" when there is no row. An error is passed on to the caller.
     ''' </summary>
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
         Dim sqlCommand As String
@@ -455,6 +461,7 @@ Public Class clsMNotesSubCategory
 
         Catch ex As Exception
             gf_RetrieveExistingCode = ""
+            Throw
         End Try
     End Function
 

@@ -298,6 +298,7 @@ Public Class clsMNotesTranxMain
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -464,6 +465,7 @@ Public Class clsMNotesTranxMain
                                                      pParam1, pParam2, pParam3, pParam4, pParam5, _
                                                      pParam6, pParam7, pParam9, pParam8, _
                                                      IIf(sFinMainCategoryCode = "", pParam10, Nothing)})
+            gf_SaveRecord = True
 
 
         Catch ex As Exception
@@ -477,7 +479,7 @@ Public Class clsMNotesTranxMain
     ''' </summary>
     ''' <returns>string</returns>
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
-        ' Returns "" when no row matches or the query throws. Errors are not shown here.
+        ' Returns "" when no row matches. A failed query is passed on to the caller.
         Dim dtsData As DataSet
         Dim dtbData As DataTable
         Dim strSelect As String
@@ -501,6 +503,7 @@ Public Class clsMNotesTranxMain
             End With
         Catch ex As Exception
             gf_RetrieveExistingCode = ""
+            Throw
         End Try
 
     End Function

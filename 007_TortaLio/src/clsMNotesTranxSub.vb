@@ -235,6 +235,7 @@ Public Class clsMNotesTranxSub
             End With
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            Return False
         End Try
     End Function
     ''' <summary>
@@ -250,7 +251,9 @@ Public Class clsMNotesTranxSub
                 Return False
             End If
 
-            gf_Validate(sFinSubCategoryCode, iCountValidated)
+            If gf_Validate(sFinSubCategoryCode, iCountValidated) = False Then
+                Return False
+            End If
             ' Any count above zero blocks the delete and shows the "LevelThreeFour" message.
             If iCountValidated > 0 Then
                 gclsError.gf_ErrorHandler("LevelThreeFour", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
@@ -398,8 +401,8 @@ Public Class clsMNotesTranxSub
     End Function
 
     ''' <summary>
-    ''' Returns the stored Code for the given id. It returns "" when no row matches or when the
-    ''' query throws, and the error is not reported.
+    ''' Returns the stored Code for the given id. It returns "" when no row matches; when the
+    ''' query throws, the error is passed on to the caller.
     ''' </summary>
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
         Try
@@ -425,6 +428,7 @@ Public Class clsMNotesTranxSub
             End With
         Catch ex As Exception
             gf_RetrieveExistingCode = ""
+            Throw
         End Try
     End Function
 

@@ -515,15 +515,16 @@ Public Class Trx_AdditionalSegmentation
                 Exit Sub
             End If
             dtTable = Me.dgvSummary.dgvData.DataSource
+            Dim sRowFilter As String = dtTable.DefaultView.RowFilter
             ' Skips the first and last columns. Each string column in turn replaces the RowFilter,
             ' and the loop stops at the first column with MaxLength > 0 whose filter leaves rows.
-            ' If none leave rows, the filter from the last string column tried stays on the view.
+            ' If none leave rows, the filter set before the loop is put back.
             For iCount = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns.Item(iCount).DataType.Equals(GetType(String)) Then
                     ' Single quotes are doubled so the filter text stays inside the RowFilter
                     ' string literal.
                     dtTable.DefaultView.RowFilter = "" & dtTable.Columns.Item(iCount).ColumnName & " Like '%" & _
-                                                    Me.lFilter.Replace("'", "''") & "%'"
+                                                    Me.lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                 End If
                 If dtTable.Columns.Item(iCount).MaxLength > 0 Then
                     If dtTable.DefaultView.Count > 0 Then
@@ -534,6 +535,7 @@ Public Class Trx_AdditionalSegmentation
                     End If
                 End If
             Next
+            If iCount > dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = sRowFilter
         Else
             Me.cboInvestingCo.Focus()
             mblnDirty = Modified.No

@@ -595,13 +595,14 @@ Public Class Trx_SOPLInvtAdj
                 Exit Sub
             End If
             dtTable = dgvSummary.dgvData.DataSource
+            Dim sRowFilter As String = dtTable.DefaultView.RowFilter
 
             ' The first and last columns are skipped. Each string column replaces the row filter
-            ' in turn.
+            ' in turn; if none qualifies, the period filter from before the loop is put back.
             For i = 1 To dtTable.Columns.Count - 2
                 If dtTable.Columns(i).DataType.Equals(GetType(System.String)) Then
                     ' Quotes are doubled for the RowFilter literal, so A'B becomes Like '%A''B%'.
-                    dtTable.DefaultView.RowFilter = "" + dtTable.Columns(i).ColumnName + " Like '%" + lFilter.Replace("'", "''") + "%'"
+                    dtTable.DefaultView.RowFilter = "" + dtTable.Columns(i).ColumnName + " Like '%" + lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") + "%'"
                 End If
 
                 ' The search ends at the first column that has a MaxLength set while the current
@@ -614,6 +615,7 @@ Public Class Trx_SOPLInvtAdj
                 End If
 
             Next
+            If i > dtTable.Columns.Count - 2 Then dtTable.DefaultView.RowFilter = sRowFilter
 
 
         Else

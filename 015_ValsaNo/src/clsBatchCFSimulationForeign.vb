@@ -830,10 +830,10 @@ ExitFunc:
             Else
 
                 Dim strStringName As String = sLocationFile
-                ' ".xlsx" is stripped before ".xls". In the other order, "Report.xlsx" would
-                ' become "Reportx". Case is ignored, so "Report.XLS" gives "Report".
-                strStringName = Regex.Replace(strStringName, ".xlsx", "", RegexOptions.IgnoreCase)
-                strStringName = Regex.Replace(strStringName, ".xls", "", RegexOptions.IgnoreCase)
+                ' Both patterns match only at the end of the name. Case is ignored, so "Report.XLS"
+                ' gives "Report".
+                strStringName = Regex.Replace(strStringName, "\.xlsx$", "", RegexOptions.IgnoreCase)
+                strStringName = Regex.Replace(strStringName, "\.xls$", "", RegexOptions.IgnoreCase)
                 sLocationFile = strStringName
 
             End If

@@ -285,10 +285,8 @@ Public Class clsTrxCashFlowSubGroupForexExport
                 strFileName = "CF Sub-group Info Forex_" & cboGroup.Text.Trim & "_" & CurrentYear & "_" & pclsCommonUseCode.gf_RetriveExportSelectedFiscalPeriod(cboPeriod)
             Else
                 sFile = strFileName
-                ' ".xlsx" is stripped before ".xls". In the other order, "Budget.xlsx" would
-                ' become "Budgetx".
-                sFile = Text.RegularExpressions.Regex.Replace(sFile, ".xlsx", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
-                sFile = Text.RegularExpressions.Regex.Replace(sFile, ".xls", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
+                sFile = Text.RegularExpressions.Regex.Replace(sFile, "\.xlsx$", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
+                sFile = Text.RegularExpressions.Regex.Replace(sFile, "\.xls$", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
                 strFileName = sFile
             End If
             ' The name is finalised here. The existence check, the report export and the reopen

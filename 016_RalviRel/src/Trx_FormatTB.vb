@@ -534,7 +534,9 @@ Public Class Trx_FormatTB
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
-            Threading.Thread.ResetAbort()
+            If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
+                Threading.Thread.ResetAbort()
+            End If
             System.Threading.Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
             Me.Enabled = True
@@ -646,7 +648,7 @@ Public Class Trx_FormatTB
 
 
                     For Each FileS In fileexcelxls
-                        If FileS.Extension = ".xls" Then
+                        If String.Equals(FileS.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
                             ' formatting dgExcel
                             Me.dgExcel.Rows.Add()
                             Me.dgExcel.Rows(Me.dgExcel.RowCount - 1).Cells(0).Value = FileS.Name
