@@ -408,7 +408,7 @@ Public Class M_NTFS_ConversionSubTranx
                 ' filter is cleared again.
                 For liIdx As Integer = 1 To dtTable.Columns.Count - 2
                     If dtTable.Columns(liIdx).DataType.Equals(GetType(String)) Then
-                        dtTable.DefaultView.RowFilter = "" & dtTable.Columns(liIdx).ColumnName & " Like '%" & pf_EscapeLikeValue(lFilter) & "%'"
+                        dtTable.DefaultView.RowFilter = "" & dtTable.Columns(liIdx).ColumnName & " Like '%" & lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                     End If
                     If dtTable.Columns(liIdx).MaxLength > 0 Then
                         If dtTable.DefaultView.Count > 0 Then
@@ -431,21 +431,6 @@ Public Class M_NTFS_ConversionSubTranx
         End If
 
     End Sub
-
-    Private Function pf_EscapeLikeValue(ByVal sValue As String) As String
-        Dim sb As New System.Text.StringBuilder
-        For Each c As Char In sValue
-            Select Case c
-                Case "*"c, "%"c, "["c, "]"c
-                    sb.Append("[").Append(c).Append("]")
-                Case "'"c
-                    sb.Append("''")
-                Case Else
-                    sb.Append(c)
-            End Select
-        Next
-        Return sb.ToString()
-    End Function
 
 #End Region
 

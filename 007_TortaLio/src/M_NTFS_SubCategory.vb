@@ -440,7 +440,7 @@ Public Class M_NTFS_SubCategory
                 If dtTable.Columns(i).DataType.Equals(GetType(String)) Then
                     ' Apostrophes are doubled so the text stays inside the quoted RowFilter
                     ' literal. For example, it's becomes it''s.
-                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & pf_EscapeLike(lFilter) & "%'"
+                    dtTable.DefaultView.RowFilter = "" & dtTable.Columns(i).ColumnName & " Like '%" & lFilter.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]") & "%'"
                 End If
 
                 ' DataColumn.MaxLength is -1 unless a length was set, so only columns with a
@@ -510,20 +510,6 @@ Public Class M_NTFS_SubCategory
 
     End Sub
 
-    Private Function pf_EscapeLike(ByVal sText As String) As String
-        Dim sb As New System.Text.StringBuilder
-        For Each c As Char In sText
-            Select Case c
-                Case "["c, "]"c, "*"c, "%"c
-                    sb.Append("[").Append(c).Append("]")
-                Case "'"c
-                    sb.Append("''")
-                Case Else
-                    sb.Append(c)
-            End Select
-        Next
-        Return sb.ToString()
-    End Function
 #End Region
 
 End Class
