@@ -36,7 +36,7 @@ Public Class clsWCopyJournalEntryData
 
     ''' <summary>
     ''' Sets up the reporting group and period lookups and shows the year type. Exceptions are
-    ''' swallowed.
+    ''' reported through the error handler.
     ''' </summary>
     Public Overloads Function gf_IntializeForm(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblPeriod As Label) As Boolean
 
@@ -58,7 +58,8 @@ Public Class clsWCopyJournalEntryData
             lblPeriod.Text = pgTransactionYearType
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_IntializeForm = False
         End Try
     End Function
 
@@ -123,7 +124,8 @@ Public Class clsWCopyJournalEntryData
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_ReversePreviousJournal = False
         End Try
     End Function
 
