@@ -196,9 +196,9 @@ Public Class clsWKeyFinancialData
                 sql = sql & "Description = '" & sVal & "'"
             End If
 
-            ' When an item key is given, only that item's own row is matched.
+            ' When an item key is given, that item's own row is excluded.
             If sFinCustomReport <> "" Then
-                sql = sql & "AND Fin_BI_KeyFinancial_Item_Code = '" & Replace(sFinCustomReport, "'", "''") & "'"
+                sql = sql & " AND Fin_BI_KeyFinancial_Item_Code <> '" & Replace(sFinCustomReport, "'", "''") & "'"
             End If
 
             dsValid = FMergeBusiness.clsConnection.gf_ExecuteDataset(sql)
@@ -442,7 +442,8 @@ Public Class clsWKeyFinancialData
             End With
             ds = Nothing
         Catch ex As Exception
-
+            Call gclsError.gf_ErrorHandler(ex, True)
+            gf_RetrieveRecord = False
         End Try
 
     End Function
@@ -1099,6 +1100,8 @@ Public Class clsWKeyFinancialData
     Public Function gf_ImportKeyFinancial(ByRef dgCriteria As DrateTix.FMerge_DataGridViewEntry, _
                                        ByRef ImportPath As String, _
                                        ByRef strAccountType As String) As Boolean
+        Dim lAppExcel As Microsoft.Office.Interop.Excel.Application = Nothing
+        Dim lBookExcel As Microsoft.Office.Interop.Excel.Workbook = Nothing
         Try
             gf_ImportKeyFinancial = True
 
@@ -1107,8 +1110,6 @@ Public Class clsWKeyFinancialData
             Dim dtblError As DataTable
             Dim dtblImport As DataTable
             Dim sFileName As String = ImportPath
-            Dim lAppExcel As Microsoft.Office.Interop.Excel.Application
-            Dim lBookExcel As Microsoft.Office.Interop.Excel.Workbook
             Dim lSheetExcel As Microsoft.Office.Interop.Excel.Worksheet
             Dim iLastRow As Integer
 
@@ -1134,6 +1135,7 @@ Public Class clsWKeyFinancialData
 
             If blnWorkSheetExist = False Then
                 gclsError.gf_ErrorHandler("InvalidIncorrectFile", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
+                Call FMergeBusiness.clsExtended.gf_KillExcelProcess(lAppExcel, lBookExcel)
                 Return False
             End If
 
@@ -1149,6 +1151,7 @@ Public Class clsWKeyFinancialData
             '*** Delete Error Worksheet ***
             pclsAutomationCOA.gf_DeleteErrorWs(lAppExcel, lBookExcel, lSheetExcel, sFileName, Me.strErrorWsNme)
             Call FMergeBusiness.clsExtended.gf_KillExcelProcess(lAppExcel, lBookExcel)
+            lAppExcel = Nothing
 
             '*** Process the file ****
             If pclsAutomationCOA.gf_ExcelConnection(sFileName, "KeyFinancialSetup$", dsImport, iLastRow, "D") Then
@@ -1189,6 +1192,7 @@ Public Class clsWKeyFinancialData
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            If lAppExcel IsNot Nothing Then Call FMergeBusiness.clsExtended.gf_KillExcelProcess(lAppExcel, lBookExcel)
 
             gf_ImportKeyFinancial = False
         End Try
@@ -1346,7 +1350,7 @@ Public Class clsWKeyFinancialData
                                 ' Ranges are compared as numbers, and a From above To is logged
                                 ' with message type 9 and the shared InvRange text.
                                 If FMergeBusiness.clsExtended.IsDBNumberNull(.Rows(i).Item(Me.sDSCol2Name)) > FMergeBusiness.clsExtended.IsDBNumberNull(.Rows(i).Item(Me.sDSCol3Name)) Then
-                                    Call ps_ImportCOAExcelValidation(tblErrorLog, "D", i + 1, 9, FMergeBusiness.clsError.resourcesError.GetString("InvRange"), sOrWorksheetName, "")
+                                    Call ps_ImportCOAExcelValidation(tblErrorLog, "C", i + 1, 9, FMergeBusiness.clsError.resourcesError.GetString("InvRange"), sOrWorksheetName, "")
                                     pf_ImportCOAExcelValidation = False
                                     blnHas = False
                                 End If
