@@ -244,20 +244,24 @@ Partial Public NotInheritable Class m_AboutBox
                     ' Mid is 1-based, and the extra 1 skips the path separator. For example, a
                     ' folder path of length 6 followed by "\x.exe" starts the name at character 8,
                     ' which gives "x.exe".
-                    .Items.Add(CStr(i), Mid(strFileName.ToString(), Len(My.Application.Info.DirectoryPath) + 2), "")
-                    w_SelectedAssembly = System.Reflection.Assembly.LoadFrom(.Items(i).Text)
+                    Dim w_Item As System.Windows.Forms.ListViewItem = .Items.Add(CStr(i), Mid(strFileName.ToString(), Len(My.Application.Info.DirectoryPath) + 2), "")
+                    w_SelectedAssembly = System.Reflection.Assembly.LoadFrom(strFileName)
                     w_SelectedASsemblyAttrib = CType(System.Attribute.GetCustomAttribute(w_SelectedAssembly,
                                                                                          GetType(System.Reflection.AssemblyDescriptionAttribute)), System.Reflection.AssemblyDescriptionAttribute)
                     w_Fileinfo = New System.IO.FileInfo(strFileName)
-                    .Items(i).SubItems.Add(w_SelectedASsemblyAttrib.Description)
+                    If Not w_SelectedASsemblyAttrib Is Nothing Then
+                        w_Item.SubItems.Add(w_SelectedASsemblyAttrib.Description)
+                    Else
+                        w_Item.SubItems.Add("-")
+                    End If
                     ' MinorRevision is the low 16 bits of Revision, so revision 5 shows as 5.
-                    .Items(i).SubItems.Add(w_SelectedAssembly.GetName().Version.Major & "." &
+                    w_Item.SubItems.Add(w_SelectedAssembly.GetName().Version.Major & "." &
                                            w_SelectedAssembly.GetName().Version.Minor & "." &
                                            w_SelectedAssembly.GetName().Version.Build & "." &
                                            w_SelectedAssembly.GetName().Version.MinorRevision)      'Module version
                     ' The column shows the file's creation time rather than its last write time.
                     ' It is converted to text in the current culture.
-                    .Items(i).SubItems.Add(w_Fileinfo.CreationTime)
+                    w_Item.SubItems.Add(w_Fileinfo.CreationTime)
                     i = i + 1
                 Next
                 ar = Nothing
@@ -280,9 +284,8 @@ Partial Public NotInheritable Class m_AboutBox
                         End If
                     Next
 
-                    ' The bare file name is resolved against the current directory. This finds the
-                    ' file only while that directory is the application folder.
-                    w_SelectedAssembly = System.Reflection.Assembly.LoadFrom(strFileDesc)
+                    ' The full path is loaded, so the current directory does not matter.
+                    w_SelectedAssembly = System.Reflection.Assembly.LoadFrom(strFileName)
                     w_SelectedASsemblyAttrib = CType(System.Attribute.GetCustomAttribute(w_SelectedAssembly,
                                                                                          GetType(System.Reflection.AssemblyDescriptionAttribute)), System.Reflection.AssemblyDescriptionAttribute)
                     w_Fileinfo = New System.IO.FileInfo(strFileName)
