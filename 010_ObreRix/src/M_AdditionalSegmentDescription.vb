@@ -131,10 +131,12 @@ Public Class M_AdditionalSegmentDescription
         ' changes only once.
         ClickTime = 1
 
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = False
         End If
-        mblnDirty = False
         ClickTime = 0
     End Sub
 
