@@ -127,11 +127,13 @@ Public Class M_AdditionalSegmetHeader
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = vbYes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = vbYes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = vbNo Then
+            ' Cleared when the user declines saving, so the close goes ahead without asking again.
+            mblnDirty = Modified.No
         End If
-        ' Cleared whatever the user answered, so the close goes ahead without asking again.
-        mblnDirty = Modified.No
         ClickTime = 0
     End Sub
 
