@@ -142,8 +142,8 @@ Public Class M_COAFormula
             pclsCOAFormula.gf_ClearForm(Me)
             sFinCode = ""
             cboEntity.Focus()
+            mblnDirty = CType(0, clsData.Modified)
         End If
-        mblnDirty = CType(0, clsData.Modified)
 
     End Sub
 
@@ -173,8 +173,8 @@ Public Class M_COAFormula
                 pclsCOAFormula.gf_IntializeForm(dgvSummary, cboGroup, cboEntity, cboCOALevelOne)
                 pclsCOAFormula.gf_ClearForm(Me)
                 sFinCode = ""
+                NavigateDown()
             End If
-            NavigateDown()
         Else
             NavigateDown()
         End If
@@ -190,8 +190,8 @@ Public Class M_COAFormula
                 pclsCOAFormula.gf_IntializeForm(dgvSummary, cboGroup, cboEntity, cboCOALevelOne)
                 pclsCOAFormula.gf_ClearForm(Me)
                 sFinCode = ""
+                NavigateUp()
             End If
-            NavigateUp()
         Else
             NavigateUp()
         End If
@@ -212,6 +212,11 @@ Public Class M_COAFormula
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            pclsCOAFormula.gf_ClearForm(Me)
+            sFinCode = ""
+            DeleteDirty = 0
+            mblnDirty = CType(0, clsData.Modified)
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -226,6 +231,11 @@ Public Class M_COAFormula
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            pclsCOAFormula.gf_ClearForm(Me)
+            sFinCode = ""
+            DeleteDirty = 0
+            mblnDirty = CType(0, clsData.Modified)
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region
