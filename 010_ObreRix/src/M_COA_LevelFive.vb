@@ -153,8 +153,8 @@ Public Class M_COA_LevelFive
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsCOALevelFive.gf_ClearForm(Me)
+                mblnDirty = clsData.Modified.No
             End If
-            mblnDirty = clsData.Modified.Yes
         End If
     End Sub
 #End Region
