@@ -71,7 +71,7 @@ Public Class M_COA_LevelFour
             pclsCOA_LevelFour.gf_FilterAccountType(cboLevelOne, cboTypeOfAccount)
             cboTypeOfAccount.Enabled = True
             cboLevel3AccountCode.Enabled = True
-            If cboLevelOne.Text("COA_Level_Code") >= "60" And cboTypeOfAccount.Text("COA_Level_Code") <= "93" Then
+            If cboLevelOne.Text("COA_Level_Code") >= "60" And cboLevelOne.Text("COA_Level_Code") <= "93" Then
                 chk9Schedule.Visible = True
             ElseIf cboLevelOne.Text("COA_Level_Code") = "96" Then
                 chk9Schedule.Visible = True
@@ -364,7 +364,12 @@ Public Class M_COA_LevelFour
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            pclsCOA_LevelFour.gf_ClearForm(Me)
+            sFinCode = ""
+            sFinCOACopyCode = ""
+            DeleteDirty = 0
+            mblnDirty = Modified.No
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -379,7 +384,12 @@ Public Class M_COA_LevelFour
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            pclsCOA_LevelFour.gf_ClearForm(Me)
+            sFinCode = ""
+            sFinCOACopyCode = ""
+            DeleteDirty = 0
+            mblnDirty = Modified.No
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
