@@ -326,6 +326,14 @@ Public Class M_COA_LevelThree
             End If
 
         Catch excError As Exception
+            pclsCOALevelThree.gf_ClearForm(Me)
+            sFinCode = ""
+            sFinCopyCode = ""
+            sCOALevelTwoCode = ""
+            sFinCOALevelTwoCode = "0"
+            DeleteDirty = 0
+            mblnDirty = 0
+            gclsError.gf_ErrorHandler(excError)
 
         End Try
 
@@ -348,6 +356,14 @@ Public Class M_COA_LevelThree
             End If
 
         Catch excError As Exception
+            pclsCOALevelThree.gf_ClearForm(Me)
+            sFinCode = ""
+            sFinCopyCode = ""
+            sCOALevelTwoCode = ""
+            sFinCOALevelTwoCode = "0"
+            DeleteDirty = 0
+            mblnDirty = 0
+            gclsError.gf_ErrorHandler(excError)
 
         End Try
 
