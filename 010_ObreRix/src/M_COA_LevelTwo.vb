@@ -69,6 +69,7 @@ Public Class M_COA_LevelTwo
                         .gf_IntializeForm(Me.dgvSummary, Me.cboLevel1AccountCode, Me.txtAccountCode)
                         .gf_ClearForm(Me)
                         Me.sFinCode = ""
+                        Me.DeleteDirty = 0
                         mblnDirty = clsData.Modified.NOTDIRTY
                         Me.tabInfomation.SelectTab("tabpSummary")
                     Else
@@ -113,10 +114,12 @@ Public Class M_COA_LevelTwo
         ' While this is 1, tabpDetails_Leave returns at once, so the user is not asked a second
         ' time about unsaved changes while closing.
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgCloseResult As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, Me.mblnDirty)
+        If dlgCloseResult = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgCloseResult = Windows.Forms.DialogResult.No Then
+            mblnDirty = clsData.Modified.NOTDIRTY
         End If
-        mblnDirty = clsData.Modified.NOTDIRTY
         ClickTime = 0
     End Sub
 
@@ -217,6 +220,7 @@ Public Class M_COA_LevelTwo
                 Me.iCurRow = Me.iCurRow - 1
             End If
         Catch ex As Exception
+            ClearFailedRecord(ex)
         End Try
     End Sub
 
@@ -230,7 +234,20 @@ Public Class M_COA_LevelTwo
                 Me.iCurRow = Me.iCurRow + 1
             End If
         Catch ex As Exception
+            ClearFailedRecord(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A record that failed to load is not kept half filled under its key: the form is cleared
+    ''' as on the summary tab and the error is shown.
+    ''' </summary>
+    Private Sub ClearFailedRecord(ByVal ex As Exception)
+        Me.pclsCOALevelTwo.gf_ClearForm(Me)
+        Me.sFinCode = ""
+        Me.DeleteDirty = 0
+        mblnDirty = clsData.Modified.NOTDIRTY
+        Me.gclsError.gf_ErrorHandler(ex)
     End Sub
 
     Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
