@@ -56,13 +56,14 @@ Public Class M_CompanySelection
             End With
             bIsFormLoad = False                             ' Set Form Load = False.
         Catch ex As Exception
+            bIsFormLoad = False                             ' Set Form Load = False.
         End Try
     End Sub
 
     Private Sub dgCoSelection_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvCoSelection.CellClick
         Try
             ' Check the CellClick is Fail.
-            If dgvCoSelection.RowCount <= 0 Then
+            If dgvCoSelection.RowCount <= 0 OrElse (e IsNot Nothing AndAlso e.RowIndex < 0) Then
                 Exit Sub
             End If
 
@@ -91,8 +92,8 @@ Public Class M_CompanySelection
     End Sub
 
     Private Sub dgCoSelection_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvCoSelection.DoubleClick
-        ' The CellClick handler ignores its arguments and reads the current row, so Nothing is
-        ' passed for both.
+        ' The CellClick handler reads the current row and only checks the row index when e is
+        ' given, so Nothing is passed for both.
         Call dgCoSelection_CellClick(Nothing, Nothing)
     End Sub
 
