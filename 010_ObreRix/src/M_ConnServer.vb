@@ -2,6 +2,8 @@ Imports FMergeBusiness
 
 Public Class M_ConnServer
 
+    Private mblnServerSaved As Boolean
+
 #Region "Form Event"
 
 
@@ -39,9 +41,12 @@ Public Class M_ConnServer
     End Function
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         If FormValidate() = True Then
+            mblnServerSaved = False
             Call CreateNewServer()
-            gclsError.gf_ErrorHandler("NewServerRegisterSuccess", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
-            Me.Close()
+            If mblnServerSaved Then
+                gclsError.gf_ErrorHandler("NewServerRegisterSuccess", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
+                Me.Close()
+            End If
         End If
 
     End Sub
@@ -79,8 +84,11 @@ Public Class M_ConnServer
             End With
             ''put it back into xml file but overrite first that client setting connection Database
             DataSet1.WriteXml(Strxmllicpath, XmlWriteMode.WriteSchema)
+            mblnServerSaved = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
+        Finally
+            mystream.Close()
         End Try
     End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
