@@ -72,6 +72,7 @@ Public Class M_CurrencyMonthly
     End Sub
 
     Private Sub chkAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAll.CheckedChanged
+        blnIntialize = True
         If Me.chkAll.Checked Then
             pclsCurrencyMonthly.gf_IntializeForm(Me.dgvCurrency, Me.cboPeriod, "all")
         Else
@@ -82,6 +83,7 @@ Public Class M_CurrencyMonthly
         Else
             Me.chkAll.Text = "Show All"
         End If
+        blnIntialize = False
     End Sub
 
     ''' <summary>
