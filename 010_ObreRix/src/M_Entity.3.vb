@@ -303,6 +303,7 @@ Partial Public Class M_Entity
                         ' The form is cleared only after the record is deleted and the form
                         ' reinitialized, matching the save-and-new path.
                         ClearForm()
+                        sFinEntityMainCode = ""
 
                         chkLockUnselectVisibility(False)
 
@@ -339,17 +340,19 @@ Partial Public Class M_Entity
         ' Only DialogResult.Yes saves first. The save goes through the save-and-close handler,
         ' so the access check and gf_Validate run again. If either fails, nothing is saved and
         ' that handler does not close the form.
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim closeResult As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If closeResult = Windows.Forms.DialogResult.Yes Then
 
             tlbBsForm_ToolBarbtnSaveNClose_Click()
 
-        End If
+        ElseIf closeResult = Windows.Forms.DialogResult.No Then
 
-        ' This runs after every answer from gf_CloseForm, not only after No. It also runs
-        ' after the save-and-close handler has already called Me.Close(). Resetting mblnDirty
-        ' here means changes that were not saved are dropped and no longer count as pending.
-        pclsEntity.gf_ClearForm(Me)
-        mblnDirty = clsData.Modified.IsClean
+            ' This runs only when the user chose not to save. Resetting mblnDirty here means the
+            ' changes are dropped and no longer count as pending.
+            pclsEntity.gf_ClearForm(Me)
+            mblnDirty = clsData.Modified.IsClean
+
+        End If
 
         ClickTime = 0
 
