@@ -346,9 +346,24 @@ Partial Public Class M_Entity
     End Sub
 
     ''' <summary>
+    ''' Shows the load error, then loads the record at iCurRow again so the form matches the position.
+    ''' </summary>
+    Private Sub ReloadCurrentRecord(ByVal ex As Exception)
+        MsgBox(ex.Message)
+        If iCurRow < 0 OrElse iCurRow >= dgvSummary.dgvData.Rows.Count Then Exit Sub
+        Try
+            sFinEntityMainCode = dgvSummary.dgvData.Rows(iCurRow).Cells(0).Value
+            RetrieveFormData(sFinEntityMainCode)
+            mblnDirty = False
+        Catch reloadEx As Exception
+            MsgBox(reloadEx.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Loads the previous summary row, using the key in column 0. iCurRow and mblnDirty change only
-    ''' after RetrieveFormData returns. Any exception is swallowed, so a failed load keeps the
-    ''' current position.
+    ''' after RetrieveFormData returns. Any exception is reported and the record at the current
+    ''' position is loaded again.
     ''' </summary>
     Private Sub NavigateUp()
         Try
@@ -360,6 +375,7 @@ Partial Public Class M_Entity
                 chkLockUnselectVisibility(True)
             End If
         Catch ex As Exception
+            ReloadCurrentRecord(ex)
 
         End Try
     End Sub
@@ -375,6 +391,7 @@ Partial Public Class M_Entity
                 chkLockUnselectVisibility(True)
             End If
         Catch ex As Exception
+            ReloadCurrentRecord(ex)
 
         End Try
     End Sub
