@@ -281,7 +281,7 @@ Partial Public Class M_Entity
     Private Sub chkShowAllCustLoc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkShowAllCustLoc.Click, chkShowAllAsLoc.Click, chkShowAllBusi.Click
         Try
             If sender.Equals(Me.chkShowAllCustLoc) Then
-                ' The grid is hidden while it is refilled and ticked. pf_RetrieveDetails swallows
+                ' The grid is hidden while it is refilled and ticked. pf_RetrieveDetails catches
                 ' its own exceptions, so the grid is shown again even when the retrieval fails.
                 Me.dgvRegion.Visible = False
                 pf_RetrieveDetails("CustLoc")
@@ -360,7 +360,7 @@ Partial Public Class M_Entity
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Function
 
