@@ -215,12 +215,14 @@ Partial Public Class M_EntityReference
         iClickTime = 1
         ' A Yes answer routes through save-and-close, so the usual security and field validation
         ' still apply.
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim closeResult As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If closeResult = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf closeResult = DialogResult.No Then
+            ' gf_ClearForm and the dirty reset run only when the user chose not to save.
+            pclsMEntityReference.gf_ClearForm(Me)
+            mblnDirty = 0
         End If
-        ' gf_ClearForm and the dirty reset run whatever gf_CloseForm returns.
-        pclsMEntityReference.gf_ClearForm(Me)
-        mblnDirty = 0
         iClickTime = 0
 
     End Sub
