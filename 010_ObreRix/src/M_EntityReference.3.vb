@@ -394,7 +394,7 @@ Partial Public Class M_EntityReference
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_EntityReference_Code").Value
                 ' iCurRow moves only after the record has loaded. If loading throws, the Catch
-                ' swallows it and the row index stays where it was.
+                ' reports it and the row index stays where it was.
                 RetrieveFormData(sFinCode)
                 ' Reset after the load, because filling the text boxes set the flag to Dirty.
                 mblnDirty = Modified.Unmodified
@@ -403,7 +403,7 @@ Partial Public Class M_EntityReference
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -426,7 +426,7 @@ Partial Public Class M_EntityReference
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
