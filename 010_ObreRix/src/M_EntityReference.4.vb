@@ -304,8 +304,11 @@ Partial Public Class M_EntityReference
                     Next
                 End With
             End If
+            Return True
 
         Catch ex As Exception
+            MsgBox(ex.Message)
+            Return False
         End Try
     End Function
 
