@@ -395,7 +395,7 @@ Public Class M_FinancialSetup
             intNoofQuater = 1
             iCurRow = iCurRow + 1
         End If
-        If CInt(sFinYearCode) = pclsFinancialSetup.checkMinFiscalID Then
+        If CInt(FMergeBusiness.clsExtended.IsDBNumberNull(sFinYearCode)) = pclsFinancialSetup.checkMinFiscalID Then
             Call DisableControl()
         Else
             Call EnableControl()
@@ -483,8 +483,8 @@ Public Class M_FinancialSetup
     Private Sub chkCrossMonth_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkCrossMonth.CheckedChanged
         str(0) = 0
 
-        ' Needs a year and both grids filled. Checking only changes period dates; unchecking also
-        ' rebuilds the quarters from the row count.
+        ' Needs a year and both grids filled. Checking changes period dates (a mid-month start also
+        ' drops surplus rows and rebuilds the quarters); unchecking rebuilds the quarters from the row count.
         If txtFiscalYear.Text <> "" And dgvPeriod.Rows.Count <> 0 And dgvQuater.Rows.Count <> 0 Then
             If chkCrossMonth.Checked = True Then
                 CrossMonthChanged(Double_Click, dgvPeriod)
@@ -666,6 +666,11 @@ Public Class M_FinancialSetup
                         Exit While
                     End If
                 End While
+                If dgvPeriod.Rows.Count > CrossCheckfull Then
+                    RemoveEndDateChanged(CrossCheckfull - 1, dgvPeriod)
+                End If
+                firstloadValidationdgvQuater = 0
+                QuaterChangedEdit(dgvPeriod.Rows.Count)
             End If
         End If
     End Sub
@@ -964,6 +969,9 @@ Public Class M_FinancialSetup
                 End If
             Next
             RemoveEndDateChanged(i + 1, dgvPeriod)
+            If i + 1 = dgvPeriod.Rows.Count - 1 AndAlso CDate(dgvPeriod.Rows(i + 1).Cells(3).Value) > dtpEDate.Value Then
+                dgvPeriod.Rows(i + 1).Cells(3).Value = Format$(dtpEDate.Value, "dd-MMM-yyyy")
+            End If
             str(0) = dgvPeriod.Rows.Count - 1
             QuaterChangedEdit(dgvPeriod.Rows.Count)
         End If
@@ -989,8 +997,9 @@ Public Class M_FinancialSetup
             ' form for a new year.
             If FMergeBusiness.clsData.gf_CloseForm(mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
+            Else
+                mblnDirty = False
             End If
-            mblnDirty = 1
         End If
     End Sub
     Private Sub chkYearLock_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkYearLock.CheckedChanged
