@@ -26,7 +26,7 @@ Public Class M_FinancialYearSelection
 
     Private Sub dgCoSelection_CellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvFinYearSelection.CellClick
         Try
-            If e.RowIndex >= 0 Then
+            If e IsNot Nothing AndAlso e.RowIndex >= 0 Then
                 ' Read by column position: column 0 holds the year code and column 1 the fiscal
                 ' year.
                 sFinYearCode = dgvFinYearSelection.CurrentRow.Cells(0).Value
@@ -56,7 +56,7 @@ Public Class M_FinancialYearSelection
                 End With
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -66,7 +66,7 @@ Public Class M_FinancialYearSelection
 
     Private Sub dgvFinPeriodSelection_CellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvFinPeriodSelection.CellClick
         Try
-            If e.RowIndex >= 0 Then
+            If e IsNot Nothing AndAlso e.RowIndex >= 0 Then
                 With dgvFinPeriodSelection
                     ' These column names must match the grid's columns exactly, including the
                     ' spelling of Fin_Quater_Code.
@@ -78,7 +78,7 @@ Public Class M_FinancialYearSelection
                 gf_ShowMenu()
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -145,6 +145,7 @@ Public Class M_FinancialYearSelection
             End With
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            gclsError.gf_ErrorHandler(ex)
         Finally
             mdiMain.Cursor = Cursors.Default
             Application.DoEvents()
