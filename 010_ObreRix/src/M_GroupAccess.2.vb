@@ -93,11 +93,14 @@ Partial Public Class M_GroupAccess
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' iClickTime is 1 only while the close prompt and any save it starts are running.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = System.Windows.Forms.DialogResult.Yes Then
+        Dim iCloseResponse As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If iCloseResponse = System.Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         End If
-        ' Unsaved changes are cleared whatever the answer to the close prompt was.
-        mblnDirty = Modified.No
+        ' Unsaved changes are cleared only when the close prompt is answered No.
+        If iCloseResponse = System.Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.No
+        End If
         iClickTime = 0
     End Sub
 
