@@ -810,16 +810,16 @@ Partial Public Class M_GroupAccess
                                         .Rows(i).Cells("GA_Delete").Value = True
                                     End If
                                 End If
-                            Case "SOCIESetup"
+                            Case "DataExtractExpSetup"
                                 If .Rows(i).Cells("GA_Save").Value = False Then
-                                    dtRowSaveProcessImpExpDataExtTool = pclsGroupAccess.dtblGroupAccess.Select("UserPrivilege_DetailCode IN ('DataExtractExpSetup') AND GA_Process = 1")
+                                    dtRowSaveProcessImpExpDataExtTool = pclsGroupAccess.dtblGroupAccess.Select("UserPrivilege_DetailCode IN ('ImpExpDataExtTool') AND GA_Process = 1")
                                     count = dtRowSaveProcessImpExpDataExtTool.Length
                                     If count > 0 Then
                                         .Rows(i).Cells("GA_Save").Value = True
                                     End If
                                 End If
                                 If .Rows(i).Cells("GA_Delete").Value = False Then
-                                    dtRowSaveProcessImpExpDataExtTool = pclsGroupAccess.dtblGroupAccess.Select("UserPrivilege_DetailCode IN ('DataExtractExpSetup') AND GA_Process = 1")
+                                    dtRowSaveProcessImpExpDataExtTool = pclsGroupAccess.dtblGroupAccess.Select("UserPrivilege_DetailCode IN ('ImpExpDataExtTool') AND GA_Process = 1")
                                     count = dtRowSaveProcessImpExpDataExtTool.Length
                                     If count > 0 Then
                                         .Rows(i).Cells("GA_Delete").Value = True
