@@ -599,7 +599,7 @@ Partial Public Class M_GroupAccess
 
                             Case "CashFlowTrans"
                                 If .Rows(row).Cells("GA_View").Value = False Then
-                                    rowListArr = pclsGroupAccess.dtblGroupAccess.Select("UserPrivilege_DetailCode IN ('ImpExpCFTemplate', 'CFDataEntryWiz', 'CFDataEntryBatch') AND GA_View = 1")
+                                    rowListArr = pclsGroupAccess.dtblGroupAccess.Select("UserPrivilege_DetailCode IN ('ImpExpCFTemplate', 'CFDataEntryWiz', 'CFDataEntryBatch', 'CFSimulation') AND GA_View = 1")
                                     If rowListArr.Length > 0 Then
                                         .Rows(row).Cells("GA_View").Value = True
                                     End If
