@@ -99,6 +99,7 @@ Partial Public Class M_GroupAccess
                 End With
             End If
         End With
+        RemoveHandler TV.AfterSelect, AddressOf TV_AfterSelect
         AddHandler TV.AfterSelect, AddressOf TV_AfterSelect
     End Sub
 
