@@ -101,7 +101,7 @@ Public Class M_GroupProfile
 
     ''' <summary>
     ''' Order of steps: user security, field validation, network check, mark system setting 2, save,
-    ''' clear the mark, restart. The mark is cleared only when the save returns True.
+    ''' clear the mark, restart. The mark is cleared either way; the restart happens only when the save returns True.
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
         With pclsGroupProfile
@@ -148,6 +148,8 @@ Public Class M_GroupProfile
                                 ' On success the whole application restarts rather than just
                                 ' closing this form.
                                 Application.Restart()
+                            Else
+                                .gs_UpdateM_SystemSetting(False, 2)
                             End If
                         End If
                     End If
@@ -163,8 +165,8 @@ Public Class M_GroupProfile
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         Else
             Me.Close()
+            mblnDirty = 0
         End If
-        mblnDirty = 0
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click
