@@ -72,9 +72,7 @@ Public Class M_GroupProfile_CFProfDiscOps
         With Me.dgvDetails
             If bIsLoadForm = False Then
                 If .SelectedCells.Item(0).ColumnIndex = 0 Or .SelectedCells.Item(0).ColumnIndex = 1 Then
-                    If (.SelectedCells(0).Value <> "" Or .SelectedCells(0).Value <> "") Then
-                        bCellIsChange = True
-                    End If
+                    bCellIsChange = True
                 End If
 
             End If
@@ -106,8 +104,8 @@ Public Class M_GroupProfile_CFProfDiscOps
             ' before closing.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         Else
+            mblnDirty = 0
             Me.Close()
         End If
-        mblnDirty = 0
     End Sub
 End Class
