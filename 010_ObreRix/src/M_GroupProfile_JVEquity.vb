@@ -101,9 +101,8 @@ Public Class M_GroupProfile_JVEquity
             ' Any answer other than Yes closes the form without saving.
             Case Else
                 Me.Close()
+                mblnDirty = clsData.Modified.No
         End Select
-
-        mblnDirty = clsData.Modified.No
     End Sub
 #End Region
 
