@@ -248,16 +248,18 @@ Public Class M_Industries
         Try
             ' At the first row (iCurRow 0) nothing happens.
             If iCurRow > 0 Then
-                sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
-                RetrieveFormData(sFinCode)
+                Dim sRowCode As String = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
+                RetrieveFormData(sRowCode)
+                sFinCode = sRowCode
                 ' Reset after loading, because setting the text boxes fires DataTextChanged, which
                 ' marks the form modified.
                 mblnDirty = 0
-                ' The row index moves only after the load succeeds; any exception is swallowed and
+                ' The row index moves only after the load succeeds; any exception is reported and
                 ' leaves the current row unchanged.
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            pclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -267,12 +269,14 @@ Public Class M_Industries
             ' Last valid index is Count - 1: with 5 rows, iCurRow 4 is the last row and nothing
             ' happens.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
-                sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
-                RetrieveFormData(sFinCode)
+                Dim sRowCode As String = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
+                RetrieveFormData(sRowCode)
+                sFinCode = sRowCode
                 mblnDirty = 0
                 iCurRow += 1
             End If
         Catch ex As Exception
+            pclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -359,8 +363,8 @@ Public Class M_Industries
             Else
                 'Clears form
                 pclsIndustry.gf_ClearForm(Me)
+                mblnDirty = 0
             End If
-            mblnDirty = 1
         End If
 
     End Sub
