@@ -105,10 +105,12 @@ Public Class M_IndustryGroup
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ClickTime = 1
         ' Yes saves and closes, but the close only happens when validation passes.
-        If clsData.gf_CloseForm(Me, mblnDirty) = vbYes Then
+        Dim iResult As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If iResult = vbYes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf iResult = vbNo Then
+            mblnDirty = 0
         End If
-        mblnDirty = 0
         ClickTime = 0
     End Sub
 
@@ -150,31 +152,47 @@ Public Class M_IndustryGroup
     End Sub
 
     Private Sub NavigateUp()
+        Dim sNewCode As String
 
         Try
-            ' On the first row nothing happens. Any error during retrieval is swallowed, and
-            ' iCurRow is left unchanged.
+            ' On the first row nothing happens. Any error during retrieval is reported, the
+            ' current record is shown again, and iCurRow is left unchanged.
             If (iCurRow > 0) Then
-                sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
-                RetrieveFormData(sFinCode)
+                sNewCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
+                RetrieveFormData(sNewCode)
+                sFinCode = sNewCode
                 mblnDirty = 0
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            Try
+                RetrieveFormData(sFinCode)
+                mblnDirty = 0
+            Catch
+            End Try
         End Try
     End Sub
 
     Private Sub NavigateDown()
+        Dim sNewCode As String
 
         Try
             ' The upper bound is the last index. With 5 rows, index 4 does not move.
             If (iCurRow < dgvSummary.dgvData.Rows.Count - 1) Then
-                sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
-                RetrieveFormData(sFinCode)
+                sNewCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
+                RetrieveFormData(sNewCode)
+                sFinCode = sNewCode
                 mblnDirty = 0
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            Try
+                RetrieveFormData(sFinCode)
+                mblnDirty = 0
+            Catch
+            End Try
         End Try
     End Sub
 
@@ -280,8 +298,8 @@ Public Class M_IndustryGroup
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 ClearForm()
+                mblnDirty = 0
             End If
-            mblnDirty = 1
         End If
     End Sub
 
