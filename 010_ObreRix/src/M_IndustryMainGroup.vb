@@ -41,6 +41,7 @@ Public Class M_IndustryMainGroup
         ' Only rows picked from the summary set sFinCode, so an empty value means the details are
         ' not tied to an existing record.
         sFinCode = ""
+        DeleteDirty = 0
 
         ClearForm()
         tabInfomation.SelectTab("tabpDetails")
@@ -54,12 +55,13 @@ Public Class M_IndustryMainGroup
         With pclsIndustryMainGroup
             If .gf_ValidateUserSecurities(False) Then
                 ' DeleteDirty is 1 only after a record was opened from the summary. It is set back
-                ' to 0 when the first tab is selected.
+                ' to 0 when the first tab is selected, and by Add, a delete or Save and New.
                 If gf_DeleteInfo(DeleteDirty) = Windows.Forms.DialogResult.Yes Then
                     .gf_DeleteRecord(sFinCode, Name)
                     .gf_IntializeForm(dgvSummary, dgvSelectIndustry, txtIndustryGroupCode)
                     ClearForm()
                     sFinCode = ""
+                    DeleteDirty = 0
                     mblnDirty = Modified.NewRecord
                     tabInfomation.SelectTab("tabpSummary")
                 End If
@@ -100,6 +102,7 @@ Public Class M_IndustryMainGroup
                     .gf_IntializeForm(dgvSummary, dgvSelectIndustry, txtIndustryGroupCode)
                     ClearForm()
                     sFinCode = ""
+                    DeleteDirty = 0
                     txtIndustryGroupCode.Focus()
                     mblnDirty = Modified.NewRecord
                 End If
@@ -111,13 +114,15 @@ Public Class M_IndustryMainGroup
         ' While this is 1, tabpDetails_Leave returns at once, so closing asks about unsaved
         ' changes only once. It is set back to 0 after the prompt.
         ClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgResult As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgResult = Windows.Forms.DialogResult.Yes Then
             ' Yes goes through the save-and-close path, so it still validates. If validation
             ' fails, the form stays open.
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgResult = Windows.Forms.DialogResult.No Then
+            ' The state is reset only when the changes are discarded.
+            mblnDirty = Modified.NewRecord
         End If
-        ' The state is reset whatever the answer was.
-        mblnDirty = Modified.NewRecord
         ClickTime = 0
     End Sub
 
@@ -261,11 +266,16 @@ Public Class M_IndustryMainGroup
 
                 mblnDirty = Modified.Original
 
-                ' The index is updated only after loading. If loading throws, the catch leaves it
-                ' on the old row.
+                ' The index is updated only after loading. If loading throws, the catch reports it,
+                ' clears the form and leaves the index on the old row.
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            ClearForm()
+            sFinCode = ""
+            DeleteDirty = 0
+            mblnDirty = Modified.NewRecord
         End Try
     End Sub
 
@@ -279,6 +289,11 @@ Public Class M_IndustryMainGroup
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            ClearForm()
+            sFinCode = ""
+            DeleteDirty = 0
+            mblnDirty = Modified.NewRecord
         End Try
     End Sub
 
@@ -310,8 +325,8 @@ Public Class M_IndustryMainGroup
                 Call tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 ClearForm()
+                mblnDirty = Modified.NewRecord
             End If
-            mblnDirty = Modified.Changed
         End If
     End Sub
 #End Region
