@@ -102,8 +102,10 @@ Public Class M_InstanceReg
             ' FileMode.Open throws when the file does not exist yet. The function then returns
             ' False, leaving the textbox empty but keeping the registry rows already loaded.
             fs = New FileStream(sReadFilePath, FileMode.Open)
-            dsetFm8.ReadXml(fs)
-            fs.Close()
+            Using fs
+                dsetFm8.ReadXml(fs)
+                fs.Close()
+            End Using
             dtblInstant = dsetFm8.Tables(dsetFm8.Tables.IndexOf("FMerge_Instance"))
 
             With dtblInstant
