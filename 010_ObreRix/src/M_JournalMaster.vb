@@ -226,6 +226,11 @@ Public Class M_JournalMaster
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            pclsJournalMaster.gf_ClearForm(Me)
+            sFinCode = ""
+            DeleteDirty = 0
+            mblnDirty = clsData.Modified.No
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -238,12 +243,17 @@ Public Class M_JournalMaster
                 RetrieveFormData(sFinCode)
                 DeleteDirty = 1
                 mblnDirty = clsData.Modified.No
-                ' Moved only after the row loaded; an exception is swallowed and leaves the
+                ' Moved only after the row loaded; an exception clears the form and leaves the
                 ' position unchanged.
                 iCurRow += 1
             End If
 
         Catch ex As Exception
+            pclsJournalMaster.gf_ClearForm(Me)
+            sFinCode = ""
+            DeleteDirty = 0
+            mblnDirty = clsData.Modified.No
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
