@@ -145,6 +145,8 @@ Public Class M_MainMenu
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Me.Show()
         End Try
     End Sub
 
@@ -233,6 +235,8 @@ Public Class M_MainMenu
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Me.Show()
         End Try
     End Sub
 
