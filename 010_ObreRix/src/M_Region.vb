@@ -282,7 +282,9 @@ Public Class M_Region
             Call pf_RetrieveRegionDetails()
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            ClearForm()
+            Me.sFinCode = ""
         End Try
     End Sub
 
@@ -318,8 +320,9 @@ Public Class M_Region
         DirtyFlag = gf_CloseForm(mblnDirty)
         If DirtyFlag = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNNew_Click()
+        Else
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.Yes
 
     End Sub
 
@@ -369,7 +372,9 @@ Public Class M_Region
             ' Sorting ascending puts unticked rows (False) before ticked rows (True).
             dgvSelectIndustry.Sort(dgvSelectIndustry.Columns("Select"), ListSortDirection.Ascending)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            ClearForm()
+            sFinCode = ""
         End Try
     End Sub
 
