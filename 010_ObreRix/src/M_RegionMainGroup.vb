@@ -85,12 +85,12 @@ Public Class M_RegionMainGroup
         iCurRow = dgvSummary.dgvData.CurrentRow.Index
         ' Cell 0 of the summary row holds the main region code used as the record key.
         sFinCode = CType(dgvSummary.dgvData.CurrentRow.Cells(0).Value, String)
+        '   Set DeleteDirty (a failed load sets it back to 0)
+        DeleteDirty = 1
         '   Retrieve record based on selection
         Call RetrieveFormData(sFinCode)
         '   Shift cursor to 1st control
         txtRegionCode.Focus()
-        '   Set DeleteDirty
-        DeleteDirty = 1
 
         '   Set mblnDirty as 0 to indicate no action or change has taken place
         mblnDirty = 0
@@ -333,7 +333,10 @@ Public Class M_RegionMainGroup
             Call pf_RetrieveRegionDetails()
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            ClearForm()
+            Me.sFinCode = ""
+            DeleteDirty = 0
         End Try
     End Sub
 
@@ -384,8 +387,9 @@ Public Class M_RegionMainGroup
             ' pass.
             If gf_CloseForm(mblnDirty) = DialogResult.Yes Then
                 Call tlbBsForm_ToolBarbtnSaveNNew_Click()
+            Else
+                mblnDirty = 0
             End If
-            mblnDirty = 1
         End If
     End Sub
 
