@@ -46,6 +46,7 @@ Public Class M_ShareOfFormulaDetail
             ' Loading fills the grid, so the form is reset to unmodified here.
             blnSchedule = False
             mblnDirty = FMergeBusiness.clsData.Modified.NotModified
+            gf_IntializeForm = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -100,9 +101,9 @@ Public Class M_ShareOfFormulaDetail
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         Else
             blnSchedule = False
+            mblnDirty = FMergeBusiness.clsData.Modified.NotModified
             Me.Close()
         End If
-        mblnDirty = FMergeBusiness.clsData.Modified.NotModified
 
     End Sub
 
