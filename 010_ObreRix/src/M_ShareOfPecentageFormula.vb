@@ -232,10 +232,12 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
         ' Raised for the whole close so that tabpDetails_Leave skips its prompt, and lowered again
         ' if the form stays open.
         ClickTime = 1
-        If clsData.gf_CloseForm(CType(Me, System.Windows.Forms.Form), mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(CType(Me, System.Windows.Forms.Form), mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = CType(0, FMergeBusiness.clsData.Modified)
         End If
-        mblnDirty = CType(0, FMergeBusiness.clsData.Modified)
         ClickTime = 0
     End Sub
 
@@ -493,7 +495,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
     ''' </summary>
     Private Sub RtxtFormula_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles RtxtFormula.KeyPress
         If Char.IsDigit(e.KeyChar) = False Then
-            If e.KeyChar = "." Or e.KeyChar = gc_strMinus Or e.KeyChar = gc_strPlus Or e.KeyChar = "*" Or e.KeyChar = "/" Or e.KeyChar = "(" Or e.KeyChar = ")" Then
+            If e.KeyChar = "." Or e.KeyChar = gc_strMinus Or e.KeyChar = gc_strPlus Or e.KeyChar = "*" Or e.KeyChar = "/" Or e.KeyChar = "(" Or e.KeyChar = ")" Or e.KeyChar = ControlChars.Back Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -576,6 +578,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
         frmShareOfFormulaDetail = New M_ShareOfFormulaDetail
         loadScheduleForm()
         frmShareOfFormulaDetail.ShowDialog()
+        frmShareOfFormulaDetail.Dispose()
     End Sub
 
     Private Sub loadScheduleForm()
