@@ -208,28 +208,34 @@ Public Class M_SubCategory
     Private Sub NavigateUp()
         Try
             ' iCurRow only changes after the neighbouring row has loaded. Any exception is
-            ' swallowed, so the position stays where it was.
+            ' reported, and the position stays where it was.
             If iCurRow > 0 Then
-                sFinSubCategoryCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_SubCategoryCode").Value
-                sFinMainCategoryCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_MainCategoryCode").Value
-                RetrieveFormData(sFinSubCategoryCode, sFinMainCategoryCode)
+                Dim sNextSub As String = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_SubCategoryCode").Value
+                Dim sNextMain As String = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_MainCategoryCode").Value
+                RetrieveFormData(sNextSub, sNextMain)
+                sFinSubCategoryCode = sNextSub
+                sFinMainCategoryCode = sNextMain
                 mblnDirty = clsData.Modified.Clean
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
         Try
             ' The last grid row has no next row, so the form stays put there.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
-                sFinSubCategoryCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_SubCategoryCode").Value
-                sFinMainCategoryCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_MainCategoryCode").Value
-                RetrieveFormData(sFinSubCategoryCode, sFinMainCategoryCode)
+                Dim sNextSub As String = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_SubCategoryCode").Value
+                Dim sNextMain As String = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_MainCategoryCode").Value
+                RetrieveFormData(sNextSub, sNextMain)
+                sFinSubCategoryCode = sNextSub
+                sFinMainCategoryCode = sNextMain
                 mblnDirty = clsData.Modified.Clean
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     ''' <summary>
@@ -293,8 +299,8 @@ Public Class M_SubCategory
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 Call pclsSubCategory.gf_ClearForm(Me)
+                mblnDirty = clsData.Modified.Clean
             End If
-            mblnDirty = clsData.Modified.Dirty
         End If
     End Sub
 End Class
