@@ -82,12 +82,14 @@ Public Class M_UserGroup
         ' While this is 1, tabpDetails_Leave skips its own save prompt, so the close prompt is the
         ' only one shown.
         ClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgResult As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgResult = Windows.Forms.DialogResult.Yes Then
             ' Save & Close closes the form only if validation passes.
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgResult = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.No
         End If
 
-        mblnDirty = Modified.No
         ClickTime = 0
     End Sub
 
@@ -144,6 +146,11 @@ Public Class M_UserGroup
     Private Sub tabInfomation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabInfomation.SelectedIndexChanged   'Click Tab Control
         ' Index 0 is the summary tab.
         If tabInfomation.SelectedIndex = 0 Then
+            ' Unsaved edits that failed to save keep the details tab open.
+            If mblnDirty = Modified.Yes Then
+                tabInfomation.SelectTab("tabpDetails")
+                Exit Sub
+            End If
             sGroupID = ""
             ClearForm()
             pclsUserGroup.gf_IntializeForm(dgvSummary, dgCompany)
@@ -162,8 +169,9 @@ Public Class M_UserGroup
             If gf_CloseForm(mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 ' Uses the Save & New path, so a confirmed save keeps the form open.
                 Call tlbBsForm_ToolBarbtnSaveNNew_Click()
+            Else
+                mblnDirty = Modified.No
             End If
-            mblnDirty = Modified.No
         End If
     End Sub
 
