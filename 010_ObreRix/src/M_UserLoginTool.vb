@@ -17,6 +17,7 @@ Public Class M_UserLoginTool
         Try
             pclsUser.gf_IntializeForm(Me.dgReportList)
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -75,6 +76,7 @@ Public Class M_UserLoginTool
                             ' Reloads the grid so the removed login no longer shows.
                             pclsUser.gf_IntializeForm(Me.dgReportList)
                         End If
+                        pfrmPasswordVerification.Dispose()
                     End If
 
                 Else
