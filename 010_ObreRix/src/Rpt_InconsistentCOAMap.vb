@@ -42,7 +42,8 @@ Public Class Rpt_InconsistentCOAMap
 
 
         Catch ex As Exception
-
+            bIsFromLoad = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub Rpt_InconsistentCOAMap_Shown(sender As Object, e As EventArgs) Handles Me.Shown
@@ -103,6 +104,7 @@ Public Class Rpt_InconsistentCOAMap
         Try
             pclsRptJournalTransaction_BYCOA.gf_InitializePeriodLookUp(cboYearLookUp, cboPeriodLookUp, bIsFrom, bIsFromLoad, pclsRptInconsistentCOAMap.pgTransactionYearType, pclsRptInconsistentCOAMap.sFirstYearCode)
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub cboFromPeriod_DataCompleteBinding(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboFromPeriod.DataCompleteBinding
@@ -174,6 +176,9 @@ Public Class Rpt_InconsistentCOAMap
             End With
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            Application.DoEvents()
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
