@@ -25,17 +25,19 @@ Public Class Rpt_InvestmentShareholdingHistory
                     SplashThread.IsBackground = True
                     Call SplashThread.Start()
                     .gf_ProcessReport(New Rpt_Container, cboFromPeriod, cboGroup, cboEntity, chkAllTransaction, chkAllEntities)
-                    ' Reached only when the report call returns normally; the Catch restores just
-                    ' the cursor.
+                    ' Reached only when the report call returns normally; the Catch stops the
+                    ' spinner itself.
                     SplashFrom.LoadingCircle1.Active = False
                 End If
             End With
             Me.Cursor = Cursors.Default
             Application.DoEvents()
         Catch ex As Exception
-            ' Exceptions are swallowed here; resetting the cursor keeps the wait cursor from
-            ' sticking.
+            ' Resetting the cursor keeps the wait cursor from sticking; the spinner is stopped
+            ' and the error is shown.
             Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -43,7 +45,7 @@ Public Class Rpt_InvestmentShareholdingHistory
         Me.Close()
     End Sub
 
-    Private Sub Rpt_InvestmentShareholdingHistory_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub Rpt_InvestmentShareholdingHistory_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             If chkSaveUponClosing.Checked Then
                 clsRptFormSetting.gs_Save_Rpt_InvestmentShareholdingHistory(Me.Name, cboGroup, chkAllTransaction, chkAllEntities, cboEntity)
@@ -69,6 +71,8 @@ Public Class Rpt_InvestmentShareholdingHistory
             pblnResult = clsData.gf_ValidateAllowViewForm("EntityProfile", clsData.UserGroupId, True)
             If Not pblnResult Then Me.Close()
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            Me.Close()
         End Try
     End Sub
 
