@@ -14,7 +14,7 @@ Public Class Rpt_JournalListingBYCOA
     ''' <summary>
     ''' Stays True until the saved settings have been restored in Load, so year changes made
     ''' during Load reach gf_InitializePeriodLookUp flagged as load-time. If a step in Load
-    ''' throws, the Catch swallows it and the flag stays True.
+    ''' throws, the Catch reports it and clears the flag.
     ''' </summary>
     Dim bIsFromLoad As Boolean = True
     Dim fMdiForm As New mdiMain
@@ -45,6 +45,8 @@ Public Class Rpt_JournalListingBYCOA
             FormLoad_PreviousFormSetting(Me, Me.Name, False)
             bIsFromLoad = False
         Catch ex As Exception
+            bIsFromLoad = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -156,10 +158,13 @@ Public Class Rpt_JournalListingBYCOA
 
     Private Sub cboYearTextChangedDetail(ByRef cboYearLookUp As DrateTix.FMerge_LookUp, ByRef cboPeriodLookUp As DrateTix.FMerge_LookUp, ByRef bIsFrom As Boolean)
         Try
-            ' Failures are swallowed, so a year change that fails leaves the period lookup as
-            ' it was.
+            ' A year change that fails is reported, and the period lookup is cleared and
+            ' disabled.
             pclsRptJournalTransaction_BYCOA.gf_InitializePeriodLookUp(cboYearLookUp, cboPeriodLookUp, bIsFrom, bIsFromLoad, pclsRpt_JournalListingBYCOA.pgTransactionYearType, pclsRpt_JournalListingBYCOA.sFirstYearCode)
         Catch ex As Exception
+            cboPeriodLookUp.Text = ""
+            cboPeriodLookUp.Enabled = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -223,7 +228,7 @@ Public Class Rpt_JournalListingBYCOA
         Dim tdProgress As New Threading.Thread(AddressOf BackgroundProcessBar)
         Try
             With pclsRpt_JournalListingBYCOA
-                If .gf_Validate(fMdiForm.ErrorProvider, cboFromYear, cboToYear, cboFromPeriod, cboToPeriod, cboView, cboSortBy) Then
+                If .gf_Validate(mdiMain.ErrorProvider, cboFromYear, cboToYear, cboFromPeriod, cboToPeriod, cboView, cboSortBy) Then
                     mdiMain.Cursor = Cursors.WaitCursor
                     tdProgress.Priority = Threading.ThreadPriority.Highest
                     tdProgress.IsBackground = True
@@ -251,7 +256,8 @@ Public Class Rpt_JournalListingBYCOA
             End With
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
-
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
