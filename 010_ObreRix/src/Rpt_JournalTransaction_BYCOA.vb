@@ -43,7 +43,8 @@ Public Class Rpt_JournalTransaction_BYCOA
             Call clsRptFormSetting.FormLoad_PreviousFormSetting(Me, Me.Name, False)
             bIsFromLoad = False
         Catch ex As Exception
-
+            bIsFromLoad = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -240,6 +241,8 @@ Public Class Rpt_JournalTransaction_BYCOA
             End With
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
