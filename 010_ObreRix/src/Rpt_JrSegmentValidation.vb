@@ -68,7 +68,9 @@ Public Class Rpt_JrSegmentValidation
             Application.DoEvents()
 
         Catch ex As Exception
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             mdiMain.Cursor = Cursors.Default
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
