@@ -87,6 +87,11 @@ Public Class Rpt_Reports_Associate_AcqDisp_TB
             End If
         Catch ex As Exception
             My.Forms.mdiMain.Cursor = Cursors.Default
+            If globalModule.SplashFrom IsNot Nothing Then
+                globalModule.SplashFrom.LoadingCircle1.Active = False
+            End If
+            Application.DoEvents()
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
