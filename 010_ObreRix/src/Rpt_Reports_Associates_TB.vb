@@ -36,6 +36,7 @@ Public Class Rpt_Reports_Associates_TB
             ' Runs last so saved filters replace the defaults set above.
             FormLoad_PreviousFormSetting(Me, Me.Name, False)
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub Rpt_Reports_Associates_TB_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
@@ -146,6 +147,8 @@ Public Class Rpt_Reports_Associates_TB
             End With
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then Call CloseSplashForm()
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub Close_Click() Handles tlbBsForm.ToolBarbtnClose_Click
