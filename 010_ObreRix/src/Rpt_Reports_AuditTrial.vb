@@ -103,7 +103,9 @@ Public Class Rpt_Reports_AuditTrial
             mdiMain.Cursor = Cursors.Default
             Application.DoEvents()
         Catch ex As Exception
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             mdiMain.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
