@@ -28,7 +28,7 @@ Public Class Rpt_Reports_BSForex
                 thrRefresh.IsBackground = True
                 thrRefresh.Start()
                 ' Validation runs on the UI thread while the progress thread is already running.
-                ' The loading circle is switched off at 469 only when validation passes.
+                ' The loading circle is switched off at 469 when validation passes, and in the catch on an error.
                 If .gf_Validate(fMdiForm.ErrorProvider, Me.cboFromPeriod, lkpLookup, Me.cboEntity, Me.cboLevel, dgReportList, intResult, True) = True Then
                     ' Both radios sit in the same panel, so at most one of these two report calls
                     ' runs per click.
@@ -41,15 +41,16 @@ Public Class Rpt_Reports_BSForex
 
                     SplashFrom.LoadingCircle1.Active = False
                 End If
-
-                ' This is skipped if an exception is raised above; the catch only restores the
-                ' cursor and shows nothing to the user.
-                lkpLookup.Dispose()
             End With
             My.Forms.mdiMain.Cursor = Cursors.Default
             Application.DoEvents()
         Catch ex As Exception
             My.Forms.mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message)
+        Finally
+            ' The lookup is released here whether or not an exception is raised above.
+            If lkpLookup IsNot Nothing Then lkpLookup.Dispose()
         End Try
     End Sub
     Private Sub Close_Click() Handles tlbBsForm.ToolBarbtnClose_Click
@@ -71,15 +72,16 @@ Public Class Rpt_Reports_BSForex
     End Sub
     Private Sub Rpt_Reports_BSForex_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
-            Dim lkpLookup As New FMerge_LookUp
-            With pclsBalanceSheet
-                .gf_IntializeForm(Me.cboFromPeriod, lkpLookup, Me.cboEntity, Me.chkRemoveZero, Me.chkShowDetail, Me.cboLevel, Me.lblFromPeriod)
-                .gf_IntializeForm(Me.dgReportList)
-            End With
+            Using lkpLookup As New FMerge_LookUp
+                With pclsBalanceSheet
+                    .gf_IntializeForm(Me.cboFromPeriod, lkpLookup, Me.cboEntity, Me.chkRemoveZero, Me.chkShowDetail, Me.cboLevel, Me.lblFromPeriod)
+                    .gf_IntializeForm(Me.dgReportList)
+                End With
+            End Using
             Call clsRptFormSetting.gf_initializeCheckBox(Me.chkSaveUponClosing)
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub Rpt_Reports_BSForex_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
