@@ -45,6 +45,8 @@ Public Class Rpt_Reports_BSYearRange
             System.Windows.Forms.Application.DoEvents()
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
@@ -85,6 +87,7 @@ Public Class Rpt_Reports_BSYearRange
             Me.cboDetails.Enabled = False
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
