@@ -32,6 +32,12 @@ Public Class Rpt_Reports_CF
     End Sub
 #End Region
 
+#Region "Form disposed event"
+    Private Sub Rpt_Reports_CF_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        fMdiForm.Dispose()
+    End Sub
+#End Region
+
 #Region "Form loading event"
     Private Sub Rpt_Reports_CF_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Reset the exclusion boxes before the saved settings are applied below, so that restored
@@ -236,7 +242,10 @@ Public Class Rpt_Reports_CF
             End With
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
-
+            If SplashFrom IsNot Nothing Then
+                SplashFrom.LoadingCircle1.Active = False
+            End If
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
