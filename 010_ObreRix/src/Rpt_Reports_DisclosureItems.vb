@@ -38,6 +38,7 @@ Public Class Rpt_Reports_DisclosureItems
 
             Call FMergeBusiness.clsRptFormSetting.gf_initializeCheckBox(Me.chkSaveUponClosing)
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -119,6 +120,8 @@ Public Class Rpt_Reports_DisclosureItems
 
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 #End Region
