@@ -219,6 +219,8 @@ Public Class Rpt_Reports_GWMontly
         Catch ex As Exception
             ' On a failure the cursor is reset so the wait cursor does not stay on.
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
