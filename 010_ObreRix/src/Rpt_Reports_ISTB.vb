@@ -21,12 +21,13 @@ Public Class Rpt_Reports_ISTB
     Private Sub ProcessClick() Handles tlbBsForm.ToolBarbtnProcess_Click
         Dim task As Thread = Nothing
         task = New Thread(AddressOf BackgroundProcessBar)
+        Dim l_LookUp As DrateTix.FMerge_LookUp = Nothing
         Try
             Dim lintMode As Integer = 0
 
 
             With pclsProfitLoss
-                Dim l_LookUp As New DrateTix.FMerge_LookUp
+                l_LookUp = New DrateTix.FMerge_LookUp
                 If .gf_Validate(fMdiForm.ErrorProvider, _
                             cboFromPeriod, _
                             l_LookUp, _
@@ -80,6 +81,8 @@ Public Class Rpt_Reports_ISTB
 
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If l_LookUp IsNot Nothing Then l_LookUp.Dispose()
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -129,7 +132,7 @@ Public Class Rpt_Reports_ISTB
 
             clsRptFormSetting.gf_initializeCheckBox(chkSaveUponClosing)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -289,6 +292,8 @@ Public Class Rpt_Reports_ISTB
             clsExtended.gf_retrieveLookUpPeriod(cboFromPeriod, lblFromPeriod.Text)
             cboFromPeriod.Focus()
             cboEntity.Enabled = True
+            chkCompare.Checked = False
+            chkCompare.Enabled = False
             If rd.Name = "rdAnalysisQuarterly" Then
 
                 chkCompare.Checked = True
