@@ -68,6 +68,8 @@ Public Class Rpt_Reports_ISYearRange
             End With
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -130,7 +132,7 @@ Public Class Rpt_Reports_ISYearRange
             clsRptFormSetting.gf_initializeCheckBox(chkSaveUponClosing)
 
         Catch ex As Exception
-            'do nothing
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
