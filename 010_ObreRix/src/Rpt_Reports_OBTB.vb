@@ -84,6 +84,8 @@ Public Class Rpt_Reports_OBTB
         Catch ex As Exception
             ' Restores the cursor so a failed report does not leave the wait cursor showing.
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub Close_Click() Handles tlbBsForm.ToolBarbtnClose_Click
