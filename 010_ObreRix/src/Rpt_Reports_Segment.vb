@@ -275,8 +275,12 @@ Public Class Rpt_Reports_Segment
                 End If
             End With
         Catch ex As Exception
-            ' A failure during validation or report building only resets the cursor here.
+            ' A failure during validation or report building resets the cursor, stops the loading
+            ' circle and shows the error.
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            System.Windows.Forms.Application.DoEvents()
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
