@@ -304,6 +304,10 @@ Public Class Rpt_Reports_SegmentError
             End If
         Catch ex As Exception
             ObreRix.mdiMain.Cursor = Cursors.Default
+            System.Windows.Forms.Application.DoEvents()
+            If globalModule.SplashFrom IsNot Nothing Then globalModule.SplashFrom.LoadingCircle1.Active = False
+            System.Windows.Forms.Application.DoEvents()
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
