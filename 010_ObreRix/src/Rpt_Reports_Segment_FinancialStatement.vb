@@ -280,8 +280,10 @@ Public Class Rpt_Reports_Segment_FinancialStatement
                 End If
             End With
         Catch ex As Exception
-            ' On an error only the cursor is reset.
+            ' On an error the cursor is reset, the loading circle turned off and the error shown.
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
