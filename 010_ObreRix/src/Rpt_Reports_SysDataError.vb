@@ -93,7 +93,9 @@ Public Class Rpt_Reports_SysDataError
             System.Windows.Forms.Application.DoEvents()
 
         Catch ex As Exception
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             mdiMain.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
