@@ -139,7 +139,7 @@ Public Class Rpt_Reports_TB
 
                         mdiMain.Cursor = Cursors.Default
 
-                        ' The loading indicator is stopped only on the success path.
+                        ' The loading indicator is stopped here and in the error handler.
                         SplashFrom.LoadingCircle1.Active = False
                         Application.DoEvents()
                     End If
@@ -148,6 +148,9 @@ Public Class Rpt_Reports_TB
         Catch ex As Exception
             ' Restores the cursor so a failed report does not leave it as a wait cursor.
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            Application.DoEvents()
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub Close_Click() Handles tlbBsForm.ToolBarbtnClose_Click
