@@ -107,8 +107,12 @@ Public Class Rpt_Reports_TBRawData
                 ' close splash screen end
             End If
         Catch ex As Exception
-            ' Restores the cursor when validation or report generation throws. No error is shown.
+            ' Restores the cursor and stops the splash when validation or report generation throws,
+            ' then shows the error.
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            Call Application.DoEvents()
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
