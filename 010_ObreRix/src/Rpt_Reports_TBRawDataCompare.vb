@@ -120,6 +120,9 @@ Public Class Rpt_Reports_TBRawDataCompare
 
         Catch ex As Exception
             ObreRix.mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            Application.DoEvents()
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
