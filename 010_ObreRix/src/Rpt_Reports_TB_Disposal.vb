@@ -77,6 +77,11 @@ Public Class Rpt_Reports_TB_Disposal
 
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If globalModule.SplashFrom IsNot Nothing Then
+                globalModule.SplashFrom.LoadingCircle1.Active = False
+                System.Windows.Forms.Application.DoEvents()
+            End If
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
