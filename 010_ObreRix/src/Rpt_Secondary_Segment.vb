@@ -42,7 +42,7 @@ Public Class Rpt_Secondary_Segment
             'Apply setting to controls ex. SplitContainer
             clsRptFormSetting.FormLoad_PreviousFormSetting(Me, Me.Name, False)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
