@@ -32,7 +32,9 @@ Public Class Rpt_Shareholding_Percentage
             Me.Cursor = Cursors.Default
             Application.DoEvents()
         Catch ex As Exception
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             Me.Cursor = Cursors.Default
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -54,7 +56,8 @@ Public Class Rpt_Shareholding_Percentage
                 Me.Close()
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            Me.Close()
         End Try
     End Sub
 
