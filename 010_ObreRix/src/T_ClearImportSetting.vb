@@ -173,6 +173,7 @@ Public Class T_ClearImportSetting
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -225,6 +226,7 @@ Public Class T_ClearImportSetting
                 btnClearImpSetting.Enabled = False
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
