@@ -57,7 +57,7 @@ Public Class T_Import
                     Exit Sub
                 End If
                 strVersion = Me.GetType.Assembly.GetName().Version.ToString
-                strVersion = strVersion.Remove(strVersion.Length - 2)
+                strVersion = strVersion.Remove(strVersion.LastIndexOf("."c))
 
                 ' The copy is taken before reformatting and unpacking, so it keeps the file
                 ' exactly as it was chosen.
@@ -66,11 +66,11 @@ Public Class T_Import
                     ' The path is split on backslashes. Every segment but the last is rebuilt into
                     ' a folder with a trailing "\", and the last segment is the file name. With no
                     ' backslash the file name stays empty and no copy is made. With two segments,
-                    ' such as "C:\co.xml", the folder stays empty.
+                    ' such as "C:\co.xml", the folder is the drive root.
                     Dim pSource As String() = strImportLocation.Split("\"c)
                     Dim strFolder As String = "", strFilename As String = "", strDestFile As String = ""
                     If pSource.Length > 0 Then
-                        If pSource.Length - 2 > 0 Then
+                        If pSource.Length - 1 > 0 Then
                             For i As Integer = 0 To pSource.Length - 2
                                 strFolder = strFolder & pSource(i) & "\"
                             Next
@@ -86,7 +86,7 @@ Public Class T_Import
 
                     If strDestFile.Length > 0 Then
                         'Check Dir Exists
-                        If FMergeBusiness.clsExtended.CheckFolderExists(strFolder) Then
+                        If FMergeBusiness.clsExtended.CheckFolderExists(strFolder) AndAlso Not System.IO.File.Exists(strFolder & strDestFile) Then
                             System.IO.File.Copy(txtImportLocation.Text, strFolder & strDestFile)
                         End If
                     End If
@@ -106,7 +106,7 @@ Public Class T_Import
                 lblnUnCompress = True
                 intLength = txtImportLocation.Text.IndexOf(".bz")
 
-                If intLength = -1 Then lblnUnCompress = False
+                If intLength = -1 OrElse Not txtImportLocation.Text.EndsWith(".bz") Then lblnUnCompress = False
 
                 If lblnUnCompress = True Then
                     FMergeBusiness.clsExtended.DecompressFile(txtImportLocation.Text)
@@ -141,9 +141,11 @@ Public Class T_Import
                         'this could happen if the Xml is corrupt, Don't delete any files then
                         If ErrorFound = False Then
 
-                            pclsImport.ImportData(txtImportLocation, txtImportPassword, chkSetPassword, CreateNewCo, ProgressBar, lblstatus)
+                            If pclsImport.ImportData(txtImportLocation, txtImportPassword, chkSetPassword, CreateNewCo, ProgressBar, lblstatus) = True Then
 
-                            System.Windows.Forms.Application.Restart()
+                                System.Windows.Forms.Application.Restart()
+
+                            End If
 
                         Else
                             gclsError.gf_ErrorHandler("InvalidImportPassword", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
