@@ -30,6 +30,7 @@ Public Class Trx_AdditionalSegmentation
     Private dsData As New DataGridView
     Private lFilter As String
     Dim dtTable As DataTable
+    Private bRetrieveFailed As Boolean
 
     Private Sub rx_AdditionalSegmentation_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ClickTime = 1
@@ -255,8 +256,8 @@ Public Class Trx_AdditionalSegmentation
         mblnDirty = Modified.Yes
         With Me.dgvDetails
             If bIsLoadForm = False Then
-                If Me.dgvDetails.SelectedCells(0).ColumnIndex = 0 Or Me.dgvDetails.SelectedCells(0).ColumnIndex = 1 Then
-                    If Me.dgvDetails.SelectedCells(0).Value <> "" Or Me.dgvDetails.SelectedCells(0).Value <> "" Then
+                If Me.dgvDetails.SelectedCells.Count > 0 AndAlso (Me.dgvDetails.SelectedCells(0).ColumnIndex = 0 Or Me.dgvDetails.SelectedCells(0).ColumnIndex = 1) Then
+                    If Convert.ToString(Me.dgvDetails.SelectedCells(0).Value) <> "" Or Convert.ToString(Me.dgvDetails.SelectedCells(0).Value) <> "" Then
                         bCellIsChange = True
                     End If
                 End If
@@ -386,10 +387,12 @@ Public Class Trx_AdditionalSegmentation
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgResult As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgResult = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgResult = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.No
         ClickTime = 0
     End Sub
 
@@ -450,12 +453,17 @@ Public Class Trx_AdditionalSegmentation
     ''' only after the load, and exceptions are swallowed.
     ''' </summary>
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
         Try
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
                 bIsLoadForm = True
                 RetrieveFormData()
                 bIsLoadForm = False
+                If bRetrieveFailed Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 DeleteDirty = Modified.Yes
                 mblnDirty = Modified.No
                 iCurRow = iCurRow - 1
@@ -467,6 +475,7 @@ Public Class Trx_AdditionalSegmentation
     End Sub
 
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
         Try
             ' At the last summary row nothing happens.
             If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then
@@ -474,6 +483,10 @@ Public Class Trx_AdditionalSegmentation
                 bIsLoadForm = True
                 RetrieveFormData()
                 bIsLoadForm = False
+                If bRetrieveFailed Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 DeleteDirty = Modified.Yes
                 mblnDirty = Modified.No
                 iCurRow = iCurRow + 1
@@ -551,7 +564,7 @@ Public Class Trx_AdditionalSegmentation
     ''' reset and the reset below is skipped.
     ''' </summary>
     Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
-        My.Forms.mdiMain.ErrorProvider.Clear()
+        Me.fMdiForm.ErrorProvider.Clear()
         With pclsTrxAdditionalSegmentation
             If ClickTime = 1 Then Exit Sub
             If Me.tabInfomation.Focused Then
@@ -574,15 +587,17 @@ Public Class Trx_AdditionalSegmentation
     End Sub
     ''' <summary>
     ''' Loads the record named by sFinCode and recomputes totals and balance. Exceptions are
-    ''' swallowed, so callers cannot tell that a load failed.
+    ''' swallowed and a failed load is recorded in bRetrieveFailed.
     ''' </summary>
     Private Sub RetrieveFormData()
+        bRetrieveFailed = True
         Try
             With pclsTrxAdditionalSegmentation
                 If .gf_RetrieveRecord(sFinCode, Me.dgvDetails, Me.cboEntity, Me.cboInvestingCo, Me.cboDetailPeriod, Me.txtRemarks, Me.chkIncludeSegment, Me.cboHeader, Me.dgvSummary, Me.cboPeriod, Me.lblDetailPeriod) Then
                     Call .gf_TotalDebitCredit(Me.dgvDetails, Me.txtTotalDebit, Me.txtTotalCredit)
                     Me.txtDiff.TextAlign = HorizontalAlignment.Right
                     Me.txtDiff.Text = FMergeBusiness.clsExtended.FormatNumber((CDbl(Me.txtTotalDebit.Text) + CDbl(Me.txtTotalCredit.Text)), False)
+                    bRetrieveFailed = False
                 End If
             End With
         Catch ex As Exception
