@@ -28,15 +28,18 @@ Public Class Trx_COAMap
 
     Dim pclsWProcessOBTB As New clsWProcessOBTB
 
+    Dim bFullTextIndexFailed As Boolean = False
+
 
     ''' <summary>
-    ''' cboEntity's Enabled state tells whether this form holds the full-text index. Load disables
+    ''' bFullTextIndexFailed tells whether this form holds the full-text index. Load sets
     ''' it when the index cannot be created, and only then is the drop skipped. If clearing the
     ''' columns throws, the Catch still drops the index.
     ''' </summary>
     Private Sub Trx_COAMap_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        RemoveHandler DelayTimer.Tick, AddressOf TimerEventProcessor
         Try
-            If Me.cboEntity.Enabled = True Then
+            If Not bFullTextIndexFailed Then
                 Me.dgvMapResult.Columns.Clear()
                 pclsWProcessCOA.gf_DropFullTextIndex()
             End If
@@ -59,6 +62,7 @@ Public Class Trx_COAMap
             mdiMain.ErrorProvider.Clear()
             mdiMain.ErrorProvider.SetError(Me.cboEntity, clsError.resourcesError.GetString("SystemLock"))
             Me.cboEntity.Enabled = False
+            bFullTextIndexFailed = True
         End If
         AddHandler DelayTimer.Tick, AddressOf TimerEventProcessor
 
