@@ -200,10 +200,12 @@ Public Class Trx_COAMap_Additional
         '//Check DirtyBit to save the form or not
         ClickTime = 1
         ' A Yes answer runs save-and-close. If validation or the save fails, the form stays open.
-        If FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgResult As Windows.Forms.DialogResult = FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgResult = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgResult = Windows.Forms.DialogResult.No Then
+            mblnDirty = 0
         End If
-        mblnDirty = 0
         ClickTime = 0
     End Sub
 
@@ -246,9 +248,9 @@ Public Class Trx_COAMap_Additional
             If .gf_Validate(mdiMain.ErrorProvider, Me.txtAccountCode, Me.txtDescription, Me.cboLevel4AccountCode, cboEntity) = True Then
 
                 '//Save Indicator
-                .gf_SaveRecord(Me.cboEntity,
+                If .gf_SaveRecord(Me.cboEntity,
                                       Me.txtAccountCode, Me.txtDescription, Me.cboLevel4AccountCode,
-                                      dgvCountry, dgvCustomerLocation, dgvIndustry)
+                                      dgvCountry, dgvCustomerLocation, dgvIndustry) = True Then
 
                 '//Reload Dgv Summary
                 pclsTrx_COAMap_Additional.gf_IntializeForm(dgvSummary, cboLevel4AccountCode, cboEntity)
@@ -260,12 +262,13 @@ Public Class Trx_COAMap_Additional
                 ' the new row is listed.
                 .gf_ClearForm(Me)
                 cboEntity.Focus()
+                mblnDirty = 0
+                End If
 
             End If
 
         End With
 
-        mblnDirty = 0
     End Sub
 
 #End Region
@@ -301,10 +304,10 @@ Public Class Trx_COAMap_Additional
             Else
                 '//Clear form
                 pclsTrx_COAMap_Additional.gf_ClearForm(Me)
+                mblnDirty = 0
 
             End If
 
-            mblnDirty = 1
         End If
     End Sub
 
