@@ -126,6 +126,10 @@ Public Class Trx_COAMap_Details_Country_Assets
 
                 End With
 
+                ' The country grid is loaded using the map code, the import row's Fin_COA_Code and the
+                ' sub-entity code.
+                .gf_RetrieveRecord(sCOAMapCode, dgvCountry, dsImport.Tables(0).Rows(0)("Fin_COA_Code"), subEntityCode)
+
                 drImport = Nothing
 
             Else
@@ -134,10 +138,6 @@ Public Class Trx_COAMap_Details_Country_Assets
                 txtDescription.Text = ""
 
             End If
-
-            ' The country grid is loaded using the map code, the import row's Fin_COA_Code and the
-            ' sub-entity code.
-            .gf_RetrieveRecord(sCOAMapCode, dgvCountry, dsImport.Tables(0).Rows(0)("Fin_COA_Code"), subEntityCode)
 
         End With
 
