@@ -99,8 +99,8 @@ Public Class Trx_COAMap_Details_Country_Customer
                 txtAccountCode.Text = ""
                 txtDescription.Text = ""
             End If
-            ' The grid is filled using Fin_COA_Code from the first header row.
-            .gf_RetrieveRecord(sCOAMapCode, dgvCountry, FMergeBusiness.clsExtended.IsDBStrNull(ds.Tables(0).Rows(0).Item("Fin_COA_Code")), subEntityCode)
+            ' The grid is filled using Fin_COA_Code from the first header row, when there is one.
+            If ds.Tables(0).Rows.Count > 0 Then .gf_RetrieveRecord(sCOAMapCode, dgvCountry, FMergeBusiness.clsExtended.IsDBStrNull(ds.Tables(0).Rows(0).Item("Fin_COA_Code")), subEntityCode)
         End With
 
     End Sub
