@@ -77,6 +77,7 @@ Public Class Trx_COAMap_Details_Industries
                                    sCOAEntity, _
                                    sCOAAccSource, Me.Name)
 
+                    mblnDirty = clsData.Modified.No
                     Me.Close()
 
                 End If
@@ -89,7 +90,6 @@ Public Class Trx_COAMap_Details_Industries
         ' A Yes answer saves through the save-and-close handler, so the form closes only if the
         ' security check and validation both pass.
         If clsData.gf_CloseForm(Me, Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
-            mblnDirty = clsData.Modified.No
             Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
         End If
 
@@ -118,9 +118,11 @@ Public Class Trx_COAMap_Details_Industries
 
 
 
-        With pclsTrxCOAMapDetailsIndustries
-            .gf_RetrieveRecord(sCOAMapCode, dgvIndustry, clsExtended.IsDBStrNull(dsCOAMapping.Tables(0).Rows(0).Item("Fin_COA_Code")), subEntityCode)
-        End With
+        If dsCOAMapping.Tables(0).Rows.Count > 0 Then
+            With pclsTrxCOAMapDetailsIndustries
+                .gf_RetrieveRecord(sCOAMapCode, dgvIndustry, clsExtended.IsDBStrNull(dsCOAMapping.Tables(0).Rows(0).Item("Fin_COA_Code")), subEntityCode)
+            End With
+        End If
 
     End Sub
 
