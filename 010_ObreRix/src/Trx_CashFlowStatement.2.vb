@@ -37,10 +37,11 @@ Partial Public Class Trx_CashFlowStatement
             Me.dgvTransferInOut.Enabled = False
             Me.dgvNonCashIncome.Enabled = False
             Me.dgvMIAcqDisp.Enabled = False
-            cboTransactionDesc.Enabled = True
+            cboTransactionDesc.Enabled = (cboCashFlowHeader.Text.Trim <> "")
             bIsLoadForm = False
         Catch EX As Exception
-
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(EX, True)
         End Try
     End Sub
     Private Sub Trx_CashFlowStatement_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
