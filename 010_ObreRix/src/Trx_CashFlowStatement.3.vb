@@ -382,7 +382,9 @@ Partial Public Class Trx_CashFlowStatement
                 End If
             End With
         Catch ex As Exception
-
+            mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
