@@ -53,6 +53,7 @@ Partial Public Class Trx_CashFlowStatement
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -97,6 +98,9 @@ Partial Public Class Trx_CashFlowStatement
                 End If
             End With
         Catch ex As Exception
+            My.Forms.mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -192,12 +196,12 @@ Partial Public Class Trx_CashFlowStatement
                         Me.ClearForm()
                         Me.bIsLoadForm = False
                         Me.cboPeriod.Focus()
+                        Me.mblnDirty = 0
                     End If
                     My.Forms.mdiMain.Cursor = Cursors.Default
                     System.Windows.Forms.Application.DoEvents()
                     SplashFrom.LoadingCircle1.Active = False
                     System.Windows.Forms.Application.DoEvents()
-                    Me.mblnDirty = 0
                 End If
             End If
         End With
@@ -208,12 +212,14 @@ Partial Public Class Trx_CashFlowStatement
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         Me.ClickTime = 1
-        If FMergeBusiness.clsData.gf_CloseForm(Me, Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgResult As Windows.Forms.DialogResult = FMergeBusiness.clsData.gf_CloseForm(Me, Me.mblnDirty)
+        If dlgResult = Windows.Forms.DialogResult.Yes Then
             ' A Yes answer goes through the full save-and-close path, including its validation.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgResult = Windows.Forms.DialogResult.No Then
+            ' The flag is cleared when the changes are discarded, so a later close check sees no changes.
+            Me.mblnDirty = 0
         End If
-        ' The flag is cleared whatever the answer, so a later close check sees no changes.
-        Me.mblnDirty = 0
         Me.ClickTime = 0
     End Sub
 
