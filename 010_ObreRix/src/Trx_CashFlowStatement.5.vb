@@ -89,6 +89,7 @@ Partial Public Class Trx_CashFlowStatement
                     bIsLoadForm = False
                     .Close()
                 End If
+                .Dispose()
             End With
         End If
     End Sub
@@ -103,6 +104,7 @@ Partial Public Class Trx_CashFlowStatement
             With [oF]
                 .StartPosition = FormStartPosition.CenterScreen
                 .ShowDialog()
+                .Dispose()
             End With
         End If
     End Sub
@@ -113,17 +115,19 @@ Partial Public Class Trx_CashFlowStatement
         ' back into this form.
         With oForm
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 
 #End Region
 
     ''' <summary>
-    ''' Moves to the previous summary row; at row 0 nothing happens. Exceptions are swallowed.
-    ''' sFinCode and sPeriod are set before retrieval, so if retrieval throws they hold the new
-    ''' row's values while iCurRow keeps the old index.
+    ''' Moves to the previous summary row; at row 0 nothing happens. If retrieval throws, the error
+    ''' is reported and sFinCode, sPeriod and iCurRow keep the current row's values.
     ''' </summary>
     Private Sub NavigateUp()
+        Dim sOldFinCode As String = sFinCode
+        Dim sOldPeriod As String = sPeriod
         Try
             If iCurRow > 0 Then
                 ' Summary cell 0 holds the record code and cell 1 holds its period.
@@ -134,10 +138,15 @@ Partial Public Class Trx_CashFlowStatement
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            sFinCode = sOldFinCode
+            sPeriod = sOldPeriod
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
     Private Sub NavigateDown()
+        Dim sOldFinCode As String = sFinCode
+        Dim sOldPeriod As String = sPeriod
         Try
             ' Bounds check keeps iCurRow + 1 a valid row. On the last row nothing happens.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
@@ -148,6 +157,9 @@ Partial Public Class Trx_CashFlowStatement
                 iCurRow += 1
             End If
         Catch ex As Exception
+            sFinCode = sOldFinCode
+            sPeriod = sOldPeriod
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
