@@ -76,6 +76,9 @@ Partial Public Class Trx_CashFlowStatement
 
         Catch ex As Exception
             bIsLoadForm = False
+            mdiMain.Cursor = System.Windows.Forms.Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 #End Region
