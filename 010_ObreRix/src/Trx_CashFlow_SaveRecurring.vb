@@ -58,17 +58,23 @@ Public Class Trx_CashFlow_SaveRecurring
         End If
     End Sub
 
+    Private Sub Trx_CashFlow_SaveRecurring_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub ClearForm()
         txtCode.Text = ""
         txtDescription.Text = ""
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
-        If FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim closeResult As Windows.Forms.DialogResult = FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty)
+        If closeResult = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf closeResult = Windows.Forms.DialogResult.No Then
+            ' The flag is cleared only when the user chose to discard the changes.
+            mblnDirty = FMergeBusiness.clsData.Modified.No
         End If
-        ' The flag is cleared whether or not the save above succeeded.
-        mblnDirty = FMergeBusiness.clsData.Modified.No
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
