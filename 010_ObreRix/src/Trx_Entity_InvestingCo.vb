@@ -254,6 +254,8 @@ Public Class Trx_Entity_InvestingCo
 
     End Sub
     Private Sub NavigateUp()
+        Dim sPrevHistoryCode As String = sEntityHistoryCode
+        Dim sPrevMainCode As String = sFinEntityMainCode
         Try
             If iCurRow > 0 Then
                 ' Column 2 of the summary grid holds the entity main code used for the
@@ -271,11 +273,16 @@ Public Class Trx_Entity_InvestingCo
             End If
 
         Catch Ex As Exception
-
+            Double_click = 0
+            sEntityHistoryCode = sPrevHistoryCode
+            sFinEntityMainCode = sPrevMainCode
+            gclsError.gf_ErrorHandler(Ex, True)
         End Try
 
     End Sub
     Private Sub NavigateDown()
+        Dim sPrevHistoryCode As String = sEntityHistoryCode
+        Dim sPrevMainCode As String = sFinEntityMainCode
         Try
             ' The last row index is Count - 1, so at that row this does nothing.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
@@ -292,7 +299,10 @@ Public Class Trx_Entity_InvestingCo
             End If
 
         Catch Ex As Exception
-
+            Double_click = 0
+            sEntityHistoryCode = sPrevHistoryCode
+            sFinEntityMainCode = sPrevMainCode
+            gclsError.gf_ErrorHandler(Ex, True)
         End Try
 
     End Sub
