@@ -161,6 +161,7 @@ Public Class Trx_Entity_TotalShareIssued
                     Call ClearForm()
                     cboEntity.Focus()
                     sFinEntityMainCode = ""
+                    sEntityHistoryCode = ""
                     mblnDirty = clsData.Modified.False
                 End If
             End If
@@ -218,6 +219,8 @@ Public Class Trx_Entity_TotalShareIssued
     End Sub
 
     Private Sub NavigateUp()
+        Dim sPrevHistoryCode As String = sEntityHistoryCode
+        Dim sPrevMainCode As String = sFinEntityMainCode
         Try
             ' Stops at the first row. Clicking Up there does nothing.
             If iCurRow > 0 Then
@@ -234,11 +237,16 @@ Public Class Trx_Entity_TotalShareIssued
 
             End If
         Catch ex As Exception
-
+            sEntityHistoryCode = sPrevHistoryCode
+            sFinEntityMainCode = sPrevMainCode
+            Double_click = 0
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
     Private Sub NavigateDown()
+        Dim sPrevHistoryCode As String = sEntityHistoryCode
+        Dim sPrevMainCode As String = sFinEntityMainCode
         Try
             ' Stops at the last row, and also when the grid is empty.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
@@ -251,6 +259,10 @@ Public Class Trx_Entity_TotalShareIssued
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            sEntityHistoryCode = sPrevHistoryCode
+            sFinEntityMainCode = sPrevMainCode
+            Double_click = 0
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
