@@ -50,7 +50,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
             End If
             objRT = Nothing
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -198,9 +198,6 @@ Partial Public Class Trx_GoodwillExchangeReserve
         objCreditAdjust As New DrateTix.FMerge_TextBox, _
         objDebitAdjust As New DrateTix.FMerge_TextBox
 
-        ' The generated journal is new unsaved data, but it matches the current inputs, so no
-        ' recalculation is pending.
-        mblnDirty = clsData.Modified.True : blnRecal = False
         'Set Previous Closing Rate
         If pclsWGoodwill.gf_MinYear(cboPeriod) Then numPreviousClosingRate.Text = numCurrentClosingRate.Text
 
@@ -209,6 +206,9 @@ Partial Public Class Trx_GoodwillExchangeReserve
             If .gf_Validate(fMdiForm.ErrorProvider, cboGoodwill) = False Then Exit Sub
             .gf_IntializeForm(objGoodwill)
         End With
+        ' The generated journal is new unsaved data, but it matches the current inputs, so no
+        ' recalculation is pending.
+        mblnDirty = clsData.Modified.True : blnRecal = False
 
         With pclsWProcessOBTB
             ' The result grid is set up for the entity before the journal rows are written into
@@ -248,8 +248,12 @@ Partial Public Class Trx_GoodwillExchangeReserve
             ' iCurRow moves only after the new record has been read, so an error on the row read
             ' leaves the position unchanged.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = Me.sFinGoodwillExchangeCode
                 Me.sFinGoodwillExchangeCode = Me.dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    Me.sFinGoodwillExchangeCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = clsData.Modified.False
                 blnRecal = False
                 iCurRow = iCurRow - 1
@@ -263,8 +267,12 @@ Partial Public Class Trx_GoodwillExchangeReserve
             ' The position stays between 0 and the last summary row. Moving past either end does
             ' nothing.
             If iCurRow < Me.dgvSummary.dgvData.Rows.Count - 1 Then
+                Dim sPrevCode As String = Me.sFinGoodwillExchangeCode
                 Me.sFinGoodwillExchangeCode = Me.dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    Me.sFinGoodwillExchangeCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = clsData.Modified.False
                 blnRecal = False
                 iCurRow = iCurRow + 1
