@@ -138,7 +138,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
 
             End With
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -257,7 +257,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
 
             End With
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -270,13 +270,14 @@ Partial Public Class Trx_GoodwillExchangeReserve
 
         ' A Yes answer runs the Save and Close path. If validation or the save fails there, the
         ' form stays open.
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim closeAnswer As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If closeAnswer = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf closeAnswer = Windows.Forms.DialogResult.No Then
+            ' These are cleared only when the user chose not to save.
+            mblnDirty = clsData.Modified.No
+            blnRecal = False
         End If
-
-        ' This is cleared whatever the answer was, including after a failed save.
-        mblnDirty = clsData.Modified.No
-        blnRecal = False
 
         iClickTime = 0
 
