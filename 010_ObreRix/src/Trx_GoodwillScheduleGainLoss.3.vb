@@ -86,9 +86,9 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
             dgResult1.Enabled = False
         Else
             cboPerentageShareHolding.Enabled = False
-            dgTB1.Enabled = True
-            dgTB2.Enabled = True
-            dgResult1.Enabled = True
+            dgTB1.Enabled = False
+            dgTB2.Enabled = False
+            dgResult1.Enabled = False
         End If
         ' The shareholding is cleared so that a holding from the previous subsidiary is never
         ' kept. If this raises cboPerentageShareHolding_TextChanged, that handler decides the grid
