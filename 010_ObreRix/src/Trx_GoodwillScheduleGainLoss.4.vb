@@ -263,7 +263,7 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
                 ' that rate is above zero. Rows whose column 7 is "BS" take the closing rate and
                 ' all others the average rate; with a closing rate of 4.2, a BS row at 0 becomes
                 ' 4.2 when editing starts.
-                If Me.dgTB1.Rows(Me.dgTB1.SelectedCells(0).RowIndex).Cells(4).Value = 0 Then
+                If clsExtended.IsDBNumberNull(Me.dgTB1.Rows(Me.dgTB1.SelectedCells(0).RowIndex).Cells(4).Value) = 0 Then
                     If Me.dgTB1.Rows(Me.dgTB1.SelectedCells(0).RowIndex).Cells(7).Value = "BS" Then
                         'closing rate
                         If clsExtended.IsDBNumberNull(Me.numTB1ClosingRate.Text) > 0 Then
