@@ -291,9 +291,10 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
                 End If
             End With
         Catch ex As Exception
-            ' Any failure while building or showing the report ends here without a message. Only
-            ' the main window's cursor is set back to default.
+            ' Any failure while building or showing the report ends here. The main window's
+            ' cursor is set back to default and the error message is shown.
             My.Forms.mdiMain.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
