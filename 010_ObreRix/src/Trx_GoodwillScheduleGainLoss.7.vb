@@ -119,6 +119,7 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
             End With
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
