@@ -83,7 +83,7 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
 
 
     Private Sub gf_sumtxtOCIItem(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles numOtherGoodwill.TextChanged, numReserve.TextChanged, numWriteOff.TextChanged, numWriteOffTax.TextChanged, numReserveTax.TextChanged, numOtherGoodwillTax.TextChanged, numOtherGoodwillNCI.TextChanged, numReserveNCI.TextChanged, numWriteOffNCI.TextChanged
-        ' An exception at any step ends the handler with nothing reported. Later steps, including
+        ' An exception at any step ends the handler and its message is shown. Later steps, including
         ' the totals and RE working, are then not run.
         Try
             ' While the form is loading, filling these nine fields must not mark the form modified
@@ -135,7 +135,7 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
 
             End With
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
