@@ -170,6 +170,7 @@ Partial Class Trx_GoodwillScheduleMain
         Catch ex As Exception
             ' Restores the cursor if the report fails partway.
             mdiMain.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
