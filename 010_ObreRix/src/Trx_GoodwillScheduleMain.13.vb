@@ -47,6 +47,7 @@ Partial Public Class Trx_GoodwillScheduleMain
                 End If
             End With
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
