@@ -57,9 +57,9 @@ Partial Public Class Trx_GoodwillScheduleMain
    '2 WriteOff
    Private Sub pf_ComputeWriteOffOCINCIAmtTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles numWriteOff.TextChanged, numWriteOffTax.TextChanged
       Try
-         ' In manual input mode the typed NCI amount must stay as entered, so nothing is
-         ' recalculated.
-         If chkOCINCIManualInput.Checked = True Then Exit Sub
+         ' In manual input mode the typed NCI amount must stay as entered, so only the totals
+         ' are recalculated.
+         If chkOCINCIManualInput.Checked = True Then Call pf_OCITotal() : Exit Sub
 
          Dim dblTotal As Double = 0
 
@@ -76,7 +76,7 @@ Partial Public Class Trx_GoodwillScheduleMain
    '3 Reserve
    Private Sub pf_ComputeReserveOCINCIAmtTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles numReserve.TextChanged, numReserveTax.TextChanged
       Try
-         If chkOCINCIManualInput.Checked = True Then Exit Sub
+         If chkOCINCIManualInput.Checked = True Then Call pf_OCITotal() : Exit Sub
          Dim dblTotal As Double = 0
          dblTotal = IsDBNumberNull(numReserve.Text) - IsDBNumberNull(numReserveTax.Text)
          dblTotal = dblTotal * (IsDBNumberNull(numOCIPercentage.Text) / 100)
@@ -89,7 +89,7 @@ Partial Public Class Trx_GoodwillScheduleMain
    '4.OtherGoodwill
    Private Sub pf_ComputeOtherGoodwillOCINCIAmtTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles numOtherGoodwill.TextChanged, numOtherGoodwillTax.TextChanged
       Try
-         If chkOCINCIManualInput.Checked = True Then Exit Sub
+         If chkOCINCIManualInput.Checked = True Then Call pf_OCITotal() : Exit Sub
          Dim dblTotal As Double = 0
          dblTotal = IsDBNumberNull(numOtherGoodwill.Text) - IsDBNumberNull(numOtherGoodwillTax.Text)
          dblTotal = dblTotal * (IsDBNumberNull(numOCIPercentage.Text) / 100)
