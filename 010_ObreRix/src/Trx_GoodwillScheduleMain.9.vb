@@ -4,8 +4,8 @@ Partial Class Trx_GoodwillScheduleMain
 #Region "'Result 5 : Disposal : Shares - not complete disposal - Deconsolidate : OCI Reclass "
 
     ''' <summary>
-    ''' Recomputes the schedule after a Result 5 edit. Column and row come from the first selected
-    ''' cell, not from e, so the lookup, forex and totals act wherever the selection sits.
+    ''' Recomputes the schedule after a Result 5 edit. Column and row come from e, so the lookup,
+    ''' forex and totals act on the edited cell whatever the selection.
     ''' </summary>
     Private Sub dgResult5_CellEndEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgResult5.CellEndEdit
         If dgResult5.SelectedCells.Count > 0 Then
@@ -15,8 +15,8 @@ Partial Class Trx_GoodwillScheduleMain
             With pclsTrxGoodwillScheduleMain
                 ' The account description lookup works by column; the forex step below works by
                 ' row.
-                .gf_GetChartOfAccDesc(dgResult5, dgResult5.SelectedCells(0).ColumnIndex, False)
-                .ForexComputationResult(dgResult5, dgResult5.SelectedCells(0).RowIndex, cboType, True)
+                .gf_GetChartOfAccDesc(dgResult5, e.ColumnIndex, False)
+                .ForexComputationResult(dgResult5, e.RowIndex, cboType, True)
                 ' Runs last because the totals read the amounts the forex step has just written.
                 ' There is no Try here, so an exception goes back to the grid event unhandled.
                 .gf_TotalDebitCredit(txtGoodwill, txtLocalInvestment, txtMI, cboType, txtMIEx, txtEx, txtInvAss, dgResult1, dgResult3, dgResult4, txtMIMeasuredFairValue, txtGoodwillArising, txtPieAcqNetAmount, chkEnable, rbtnOptionOne, rbtnOptionTwo, cboEntity.Text("Fin_Entity_Main_Code"), clsExtended.gf_Period(dtpDate.Value), cboPerentageShareHolding, dgResult5, dgResult6, txtPAcquisition, txtPiecemealAcquisition, txtPiecemealCostofInvestment, txtPiecemealDisposalCompany, txtPiecemealDisposalProceed, txtPiecemealDisposalGroup, numPMDispGoodwillImpairmentAmt, dgResult8, txtResult5Total, txtResult5Percentage, txtResult5Compute, txtResult5Rate, txtResult5MI, txtResultOCI, rbtnAssociates)
