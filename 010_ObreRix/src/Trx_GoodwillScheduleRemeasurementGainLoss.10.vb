@@ -16,8 +16,8 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
                 End If
             End If
         Catch ex As Exception
-            ' Any failure during validation or retrieval shows 0 instead of an error.
-            numRemainPostAcqReserveCurYr.Text = "0"
+            ' Any failure during validation or retrieval is reported, and the amount box keeps its previous value.
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
     Private Sub btnRemainImpairmentGoodwill_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemainImpairmentGoodwill.Click
@@ -38,8 +38,8 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
             ' This clears only the local alias. The form's field still holds the instance.
             cls = Nothing
         Catch ex As Exception
-            ' As above, an exception shows 0 rather than leaving the stale amount.
-            numRemainImpairmentGoodwill.Text = "0"
+            ' As above, an exception is reported and the previous amount stays.
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 End Class
