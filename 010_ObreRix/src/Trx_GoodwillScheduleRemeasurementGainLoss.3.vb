@@ -73,7 +73,7 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
             dgResult2.Enabled = False
         Else
             cboPerentageShareHolding.Enabled = False
-            dgTB1.Enabled = True
+            dgTB1.Enabled = False
             dgResult1.Enabled = False
             dgResult2.Enabled = False
         End If
