@@ -142,9 +142,10 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
                 End If
             End With
         Catch ex As Exception
-            ' Any failure while building or showing the report only restores the default cursor on
-            ' the main MDI form.
+            ' Any failure while building or showing the report restores the default cursor on
+            ' the main MDI form and tells the user why no report appeared.
             My.Forms.mdiMain.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
