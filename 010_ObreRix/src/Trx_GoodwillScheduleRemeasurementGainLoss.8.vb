@@ -35,6 +35,7 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
 				End If
 			End With
 		Catch ex As Exception
+			MessageBox.Show(ex.Message)
 		End Try
 
 	End Sub
@@ -66,7 +67,7 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
 												  , numResult1TotalDebit, numResult1TotalCredit, numResult2TotalDebit, numResult2TotalCredit _
 												  , numRemainPostAcqReserve, numRemainPostAcqReserveCurYr, cboShareOfResult _
 												  , cboShareOfTax, numResult2ShareofResultDebit, numResult2ShareofResultCredit _
-												  , numResult2CurYrTotalDebit _
+												  , numResult2ShareofTaxDebit _
 															, numResult2ShareofTaxCredit)
 						' Current-year totals depend on the newly generated grids, so they are
 						' refreshed here.
