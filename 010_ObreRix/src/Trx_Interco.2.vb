@@ -11,6 +11,10 @@ Partial Public Class Trx_Interco
 #Region "Form / Grid / Misc  Control Events"
 
     Private Sub Trx_Interco_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If gf_ValidateAllowViewForm("InterCoSetup", UserGroupId, False) = False Then
+            Me.Close()
+            Exit Sub
+        End If
         Call pclsTrxInterco.gf_SetMaxlength(Me, "Trx_Interco")
 
         With pclsTrxInterco
@@ -46,8 +50,8 @@ Partial Public Class Trx_Interco
         tabInfomation.SelectTab("tabpSummary")
         bIsFormLoad = False
 
-        ' The view permission is checked only after the form is shown, so a user without access
-        ' sees it briefly before it closes.
+        ' The view permission is checked before any data is loaded and again once the form is
+        ' shown.
         If gf_ValidateAllowViewForm("InterCoSetup", UserGroupId, False) = False Then
             Me.Close()
         End If
@@ -156,6 +160,7 @@ Partial Public Class Trx_Interco
             End If
 
         Catch p_unknowErr
+            gclsError.gf_ErrorHandler(p_unknowErr)
         End Try
     End Sub
 #End Region
