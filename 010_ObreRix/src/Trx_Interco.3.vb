@@ -123,13 +123,15 @@ Partial Public Class Trx_Interco
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' ClickTime stays 1 only while the close prompt and any save it triggers are running.
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgAnswer As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgAnswer = DialogResult.Yes Then
             ' Answering Yes runs the full Save and Close path. A failed validation there leaves
             ' the form open.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgAnswer = DialogResult.No Then
+            ' The flag is reset only after No, so the pending changes are dropped.
+            mblnDirty = clsData.Modified.Clean
         End If
-        ' The flag is reset whatever the answer, so after No the pending changes are dropped.
-        mblnDirty = clsData.Modified.Clean
         ClickTime = 0
     End Sub
 
@@ -262,6 +264,11 @@ Partial Public Class Trx_Interco
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
         Catch ex As Exception
+            bIsFormLoad = False
+            Cursor = Cursors.Default
+            Application.DoEvents()
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
