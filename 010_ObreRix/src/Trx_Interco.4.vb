@@ -169,7 +169,7 @@ Partial Public Class Trx_Interco
                             ' Only the exact text "Yes" counts as exclude-all. When it is set, the
                             ' account cells are locked and greyed because the whole entity pair is
                             ' excluded. Otherwise they are left editable.
-                            If .Item("ExcludeAll") = "Yes" Then
+                            If clsExtended.IsDBStrNull(.Item("ExcludeAll")) = "Yes" Then
                                 blnIsAllSelect = True
                             Else
                                 blnIsAllSelect = False
