@@ -223,6 +223,10 @@ Partial Public Class Trx_JournalEntry : Inherits DrateTix.bsForm
 
             End If
         Catch ex As Exception
+            mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then
+                SplashFrom.LoadingCircle1.Active = False
+            End If
             gclsError.gf_ErrorHandler(ex, True)
             sMsg = ""
         End Try
