@@ -183,9 +183,10 @@ Partial Public Class Trx_JournalEntry
             End With
 
         Catch err As Exception
-            ' Any error while building or showing the report is not shown; only the main window
-            ' cursor is set back to default.
+            ' Any error while building or showing the report is shown to the user, and the main
+            ' window cursor is set back to default.
             mdiMain.Cursor = Cursors.Default
+            gclsError.gf_ErrorHandler(err, True)
         End Try
     End Sub
     Public Overridable Sub tlbBsForm_UseRecurringMenuItem_Click()
@@ -224,6 +225,7 @@ Partial Public Class Trx_JournalEntry
                         .Close()
                     End If
                 End With
+                oRecurring.Dispose()
             End If
         End With
     End Sub
@@ -246,6 +248,7 @@ Partial Public Class Trx_JournalEntry
     Public Overridable Sub tlbBsForm_EditRecurringMenuItem_Click()
         Dim oEditRecurring As New Trx_JournalEntry_Template
         oEditRecurring.ShowDialog()
+        oEditRecurring.Dispose()
     End Sub
 #End Region
 
@@ -275,7 +278,8 @@ Partial Public Class Trx_JournalEntry
                 iCurRow -= 1
             End If
         Catch err As Exception
-
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(err, True)
         End Try
 
     End Sub
@@ -300,7 +304,8 @@ Partial Public Class Trx_JournalEntry
                 iCurRow += 1
             End If
         Catch err As Exception
-
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(err, True)
         End Try
     End Sub
     Public Overridable Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs)
