@@ -125,11 +125,13 @@ Public Class Trx_JournalEntry_SaveRecurring
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' A Yes answer runs the full save path, so access and field checks still apply and a
         ' failed save leaves the form open.
-        If gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
-            tlbBsForm_ToolBarbtnSaveNClose_Click()
-        End If
-        ' Cleared whatever the answer, so a later close does not prompt again.
-        mblnDirty = 0
+        Select Case gf_CloseForm(Me, mblnDirty)
+            Case DialogResult.Yes
+                tlbBsForm_ToolBarbtnSaveNClose_Click()
+            Case DialogResult.No
+                ' Cleared when the changes are discarded, so a later close does not prompt again.
+                mblnDirty = 0
+        End Select
     End Sub
 
     ''' <summary>
