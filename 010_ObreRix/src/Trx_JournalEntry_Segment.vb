@@ -102,10 +102,10 @@ Public Class Trx_JournalEntry_Segment
             ' them.
             blnSegmet = True
             Hide()
-        End If
 
-        ' reset dirty flag
-        mblnDirty = Modified.No
+            ' reset dirty flag
+            mblnDirty = Modified.No
+        End If
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
@@ -196,7 +196,7 @@ Public Class Trx_JournalEntry_Segment
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
