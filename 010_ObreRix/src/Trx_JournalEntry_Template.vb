@@ -73,6 +73,8 @@ Public Class Trx_JournalEntry_Template
             chkReclassType.Visible = True
             bIsLoadForm = False
         Catch ex As Exception
+            bIsLoadForm = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 
