@@ -593,7 +593,7 @@ Public Class Trx_MIAsscociatesSchedule
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -652,7 +652,7 @@ Public Class Trx_MIAsscociatesSchedule
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -849,7 +849,7 @@ Public Class Trx_MIAsscociatesSchedule
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 #End Region
@@ -1044,7 +1044,7 @@ Public Class Trx_MIAsscociatesSchedule
 
                 'Display With Debit & Credit Column
                 txtTotalDebit.Text = ltxtTotalDebit.Text
-                txtTotalCredit.Text = ltxtTotalDebit.Text
+                txtTotalCredit.Text = ltxtTotalCredit.Text
 
             ElseIf lstrSupportingSchedule = "W_MinorityInterestShareofProfit" Then
 
@@ -1070,7 +1070,7 @@ Public Class Trx_MIAsscociatesSchedule
 
                 'Display With Debit & Credit Column
                 txtTotalDebit.Text = ltxtTotalDebit.Text
-                txtTotalCredit.Text = ltxtTotalDebit.Text
+                txtTotalCredit.Text = ltxtTotalCredit.Text
 
             ElseIf lstrSupportingSchedule = "W_ProcessAssociate_piecemeal" Then
                 Dim AggregateCode As String = ""
@@ -1352,6 +1352,7 @@ Public Class Trx_MIAsscociatesSchedule
             txtTotalCredit.Text = "0"
             txtTotalDebit.Text = "0"
             txtResult.Text = "0"
+            blnRecal = True
         End If
 
     End Sub
