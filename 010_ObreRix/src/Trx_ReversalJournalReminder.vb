@@ -117,13 +117,13 @@ Public Class Trx_ReversalJournalReminder
 
     Private Sub dgJournal_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgJournal.CellClick
 
-        ' The empty Catch drops every failure in this handler, including ones raised after the
-        ' reminder row has been deleted.
+        ' The Catch reports every failure in this handler to the user.
         Try
             Select Case e.ColumnIndex
-                ' Column 14 is the reversal column. A header click gives RowIndex -1, so
-                ' Rows(e.RowIndex) throws and the Catch below drops it.
+                ' Column 14 is the reversal column. A header click gives RowIndex -1 and does
+                ' nothing.
                 Case 14 ' Reversal
+                    If e.RowIndex < 0 Then Exit Sub
                     If gf_ValidateAllowProcessForm("JournalEntry", clsData.UserGroupId) Then
                         ' If the year is locked, the handler returns before anything is read or
                         ' written.
@@ -163,9 +163,6 @@ Public Class Trx_ReversalJournalReminder
                             Exit Sub
                         End If
 
-                        ' This runs before the dgResult row count is checked, so the reminder is
-                        ' removed even when no entry screen opens.
-                        Call clsConnection.gf_ExecuteDataset("DELETE FROM Trx_Journal_Reminder WHERE Fin_JournalCode='" & Replace(strJournalCode, "'", "''") & "' ")
                         Call Me.cboGroup.ReturnID(clsExtended.IsDBStrNull(Me.dgJournal.Rows(e.RowIndex).Cells(2).Value), "Fin_Entity_Main_Code")
                         Call Me.cboEntitySec.ReturnID(clsExtended.IsDBStrNull(Me.dgJournal.Rows(e.RowIndex).Cells(3).Value), "Fin_Entity_Main_Code")
                         ' When column 11 holds zero, the aggregate entity is taken from column 12.
@@ -208,6 +205,9 @@ Public Class Trx_ReversalJournalReminder
                                 ' the secondary entity. The flag after strJournal is True only
                                 ' when a secondary entity is set.
                                 CallByName(mySourceForm, "gf_LoadWizardSegmentResult", CallType.Method, Me.dgResult, Me.cboAggregate, IIf(Not cboGroup.Text = "", cboGroup, cboEntitySec), Me.dtpDate, Me.txtAggregate.Text, pblnMoveAggregate.Checked, False, False, True, strJournal, IIf(Not Me.cboEntitySec.Text = "", True, False), "", "", False, False)
+                                ' The reminder is removed only once the entry screen has
+                                ' received the reversal lines.
+                                Call clsConnection.gf_ExecuteDataset("DELETE FROM Trx_Journal_Reminder WHERE Fin_JournalCode='" & Replace(strJournalCode, "'", "''") & "' ")
                                 Me.Close()
                                 mySourceForm.BringToFront()
                             End If
@@ -217,6 +217,7 @@ Public Class Trx_ReversalJournalReminder
                     End If
             End Select
         Catch Exp As Exception
+            gclsError.gf_ErrorHandler(Exp, True)
 
         End Try
 
