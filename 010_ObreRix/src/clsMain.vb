@@ -127,6 +127,7 @@ Public Class clsMain
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
 
@@ -394,6 +395,7 @@ Public Class clsMain
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
 
@@ -437,9 +439,9 @@ Public Class clsMain
 
                                     SelectIconTreeNode(objItem.IconName, objTreeview, objItem, 1)
 
-                                    If InStr(objData(pbyIdx).Item("IconName"), "_") > 0 Then
+                                    If InStr(objItem.IconName, "_") > 0 Then
                                         Dim strModule As String
-                                        strModule = Mid(objData(pbyIdx).Item("IconName"), 1, InStr(objData(pbyIdx).Item("IconName"), "_") - 1)
+                                        strModule = Mid(objItem.IconName, 1, InStr(objItem.IconName, "_") - 1)
 
                                         objItem.SelectedImageKey = clsExtended.IsDBStrNull(strModule) & "_open"
 
@@ -448,7 +450,7 @@ Public Class clsMain
                                         SelectIconTreeNode(objItem.IconName, objTreeview, objItem, 1)
                                     End If
 
-                                    strLayout = CType(objData(pbyIdx).Item("Layout"), String)
+                                    strLayout = objItem.Layout
 
                                     Select Case strLayout
                                         Case "Vertical", "Flow"
@@ -508,9 +510,8 @@ Public Class clsMain
         If Not (objTreeNode Is Nothing) Then
             objSelectedNode = objTreeNode
             objTreeview.SelectedNode = objTreeNode
+            Call pf_LoadTreeSelection()
         End If
-
-        Call pf_LoadTreeSelection()
 
     End Sub
 
@@ -543,7 +544,7 @@ Public Class clsMain
         Dim intIdx As Integer
 
         Try
-            For intIdx = 0 To CopyInForm.pnlBackground.Controls.Count - 1
+            For intIdx = CopyInForm.pnlBackground.Controls.Count - 1 To 0 Step -1
                 Try
                     CopyInForm.pnlBackground.Controls(intIdx).Dispose()
                 Catch ex As Exception
@@ -746,7 +747,7 @@ Public Class clsMain
 
                                 If objFlowLayout1.Controls.Count > 0 Then
                                     objLabel.Dock = DockStyle.Bottom
-                                    objData = .Select("LayOutExtra <> ''")
+                                    objData = .Select("[Parent] = '" & objTreeNode.Name & "' AND LayOutExtra <> ''")
                                     If objData.Length > 0 Then
                                         objLabel.Text = clsExtended.IsDBStrNull(objData(0)("LayOutExtra"))
                                     End If
@@ -826,7 +827,7 @@ Public Class clsMain
 
                                 If objFlowLayout1.Controls.Count > 0 Then
                                     objLabel.Dock = DockStyle.Bottom
-                                    objData = .Select("LayOutExtra <> ''")
+                                    objData = .Select("[Parent] = '" & objTreeNode.Name & "' AND LayOutExtra <> ''")
                                     If objData.Length > 0 Then
                                         objLabel.Text = clsExtended.IsDBStrNull(objData(0)("LayOutExtra").ToString)
                                     End If
@@ -1176,6 +1177,7 @@ Public Class clsMain
         Dim rect As Rectangle = New Rectangle(0, 0, iSize.Width, iSize.Height)
 
         grph.DrawImage(mg, rect, 0, 0, mg.Width, mg.Height, GraphicsUnit.Pixel)
+        grph.Dispose()
         Return result
     End Function
 #End Region
