@@ -108,6 +108,7 @@ Public Class FMerge_NumberBox_ext
     <Category("DralaNor_Custom"), DefaultValue("String")> _
     Overrides Property Text() As String
         Set(ByVal Value As String)
+            txtNumber.ForeColor = Color.Black
             txtNumber.Text = Value
         End Set
         Get
@@ -171,12 +172,12 @@ Public Class FMerge_NumberBox_ext
                 If e.KeyChar = ChrW(Keys.Back) Then
                     .Text = .Text.Remove(.SelectionStart, .SelectionLength)
                 End If
-                If .Text <> "" And .Text <> "-" Then
+                If .Text <> "" And .Text <> "-" And .Text <> "-." Then
                     ' Length is measured on the number after conversion through Double, so group
                     ' separators do not count: "1,234" counts as 4. A lone "-" is skipped because
                     ' CDbl would fail on it.
                     Dim str As String = CDbl(.Text)
-                    If str.Length >= intMaxLength Then
+                    If str.Length >= intMaxLength AndAlso e.KeyChar <> ChrW(Keys.Back) Then
                         e.Handled = True
                         GoTo I
                     End If
@@ -220,7 +221,7 @@ Public Class FMerge_NumberBox_ext
                             e.Handled = True
                         End If
                         ' Nothing may be typed in front of a leading minus.
-                        If .Text.IndexOf("-") = 0 AndAlso .SelectionStart <= .Text.IndexOf("-") Then e.Handled = True 'not Negative number and position to next to '-'
+                        If .Text.IndexOf("-") = 0 AndAlso .SelectionStart <= .Text.IndexOf("-") AndAlso .SelectionLength = 0 Then e.Handled = True 'not Negative number and position to next to '-'
                     Else
                         e.Handled = True
                     End If
@@ -245,7 +246,7 @@ Public Class FMerge_NumberBox_ext
                         e.Handled = True
                         Exit Sub
                     End If
-                    If .Text.IndexOf("-") = 0 AndAlso .SelectionStart <= .Text.IndexOf("-") Then e.Handled = True 'not Negative number and position to next to '-'
+                    If .Text.IndexOf("-") = 0 AndAlso .SelectionStart <= .Text.IndexOf("-") AndAlso .SelectionLength = 0 Then e.Handled = True 'not Negative number and position to next to '-'
                 End If
 ' Jump target that keeps whatever e.Handled was set to.
 I:
