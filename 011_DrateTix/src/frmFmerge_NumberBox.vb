@@ -10,8 +10,8 @@ Public Class frmFmerge_NumberBox
     ''' </summary>
     Public blnCal As Boolean = False
     ''' <summary>
-    ''' A value of 0 doubles as "no pending operand". A running total that lands on exactly 0 is
-    ''' treated like a fresh start by the next operator.
+    ''' Running total. Whether an operand is pending is told by strPreviosSign, so a total of
+    ''' exactly 0 is kept like any other value.
     ''' </summary>
     Public decTotal As Double
     ''' <summary>
@@ -107,7 +107,7 @@ Public Class frmFmerge_NumberBox
                 '原為其他數字
                 If objBtn Is btnPoint Then
                     '新值是小數點
-                    If txtCalculator.Text.IndexOf(".") > 0 And txtCalculator.SelectionStart >= txtCalculator.Text.IndexOf(".") + 1 Then Exit Sub
+                    If txtCalculator.Text.Contains(".") Then Exit Sub
                     txtCalculator.Text = txtCalculator.Text & btnPoint.Text
                     Exit Sub
                 Else
@@ -175,8 +175,9 @@ Public Class frmFmerge_NumberBox
         If txtCalculator.Text = "" Then Exit Sub
 
         strTmp = txtCalculator.Text
-        ' One character is removed from the end. A single digit leaves "", and "-5" leaves "-".
+        ' One character is removed from the end. A display left empty or holding only "-" shows "0".
         strTmp = strTmp.Remove(strTmp.Length - 1)
+        If strTmp = "" Or strTmp = "-" Then strTmp = "0"
         txtCalculator.Text = strTmp
         txtCalculator.Focus()
     End Sub
@@ -184,7 +185,7 @@ Public Class frmFmerge_NumberBox
     '清空
     Private Sub btnClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClear.Click
         txtCalculator.Text = "0"
-        ' Resetting to 0 makes the next operator take the display as the new first operand.
+        ' Clearing the pending operator makes the next operator take the display as the new first operand.
         decTotal = 0
         strPreviosSign = ""
         txtCalculator.Focus()
@@ -208,8 +209,12 @@ Public Class frmFmerge_NumberBox
         txtCalculator.Focus()
     End Sub
     Private Sub btnEqual_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEqual.Click
-        ' With no pending operator, decTotal keeps its value.
-        Calculation()
+        ' With no pending operator, the display itself is the result.
+        If strPreviosSign = "" Then
+            decTotal = CDec(txtCalculator.Text)
+        Else
+            Calculation()
+        End If
         ' Tag is set before Close so that code reading the form after closing can tell an equals
         ' close from Escape, X or losing focus.
         Me.Tag = "Equal"
@@ -217,9 +222,9 @@ Public Class frmFmerge_NumberBox
     End Sub
 
     Private Sub btnCalPress(ByVal objBtn As Object)
-        ' This branch runs for the first operator, or whenever the total is 0. Then the display
+        ' This branch runs when no operator is pending. Then the display
         ' becomes the first operand and no arithmetic runs.
-        If decTotal = 0 Then   '是第一次按運算鈕
+        If strPreviosSign = "" Then   '是第一次按運算鈕
             decTotal = CDec(txtCalculator.Text)
             strPreviosSign = objBtn.text
         Else
@@ -299,11 +304,12 @@ Public Class frmFmerge_NumberBox
         Dim strArr1() As String
 
         '是否已經有小數點
+        If blnCal = False AndAlso (Char.IsDigit(e.KeyChar) OrElse CStr(e.KeyChar) = ".") Then
         If txtCalculator.Text.Contains(".") = True Then '已經有小數點的情況
             '小數點控制
             strArr1 = Split(Trim(txtCalculator.Text), ".")     '放入陣列 取小數點之前兩位數
-            ' These length limits run before the Backspace test, so once the text is over a limit,
-            ' Backspace is blocked as well.
+            ' These length limits apply only to a digit or point added to the current number, so
+            ' operators and Backspace still pass.
             If strArr1(0).Length > 14 Then '控制整數字數小於14碼
                 e.Handled = True
                 Exit Sub
@@ -317,6 +323,7 @@ Public Class frmFmerge_NumberBox
                 e.Handled = True
                 Exit Sub
             End If
+        End If
         End If
 
         ' Backspace falls through to the text box's own handling.
@@ -332,7 +339,7 @@ Public Class frmFmerge_NumberBox
                 ' Typed operators repeat btnCalPress; change both together.
                 If CStr(e.KeyChar) = "-" Then
                     e.Handled = True '不處理
-                    If decTotal = 0 Then   '是第一次按運算鈕
+                    If strPreviosSign = "" Then   '是第一次按運算鈕
                         decTotal = CDec(txtCalculator.Text)
                         strPreviosSign = "-"
                     Else
@@ -344,7 +351,7 @@ Public Class frmFmerge_NumberBox
                     Exit Sub
                 ElseIf CStr(e.KeyChar) = "+" Then
                     e.Handled = True '不處理
-                    If decTotal = 0 Then   '是第一次按運算鈕
+                    If strPreviosSign = "" Then   '是第一次按運算鈕
                         decTotal = CDec(txtCalculator.Text)
                         strPreviosSign = "+"
                     Else
@@ -356,7 +363,7 @@ Public Class frmFmerge_NumberBox
                     Exit Sub
                 ElseIf CStr(e.KeyChar) = "*" Then
                     e.Handled = True '不處理
-                    If decTotal = 0 Then   '是第一次按運算鈕
+                    If strPreviosSign = "" Then   '是第一次按運算鈕
                         decTotal = CDec(txtCalculator.Text)
                         strPreviosSign = "*"
                     Else
@@ -368,7 +375,7 @@ Public Class frmFmerge_NumberBox
                     Exit Sub
                 ElseIf CStr(e.KeyChar) = "/" Then
                     e.Handled = True '不處理
-                    If decTotal = 0 Then   '是第一次按運算鈕
+                    If strPreviosSign = "" Then   '是第一次按運算鈕
                         decTotal = CDec(txtCalculator.Text)
                         strPreviosSign = "/"
                     Else
