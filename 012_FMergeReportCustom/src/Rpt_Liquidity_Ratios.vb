@@ -289,8 +289,8 @@ Public Class Rpt_Liquidity_Ratios
                     'Determine the data query options
                     '----------------------------
                     pf_TransactionType()
-                    pf_Percentage()
                     pf_ReportType()
+                    pf_Percentage()
 
                     'Print out report
                     pclsTrialBalance.gf_ProcessReportRatio( _
