@@ -129,11 +129,28 @@ Public Class Rpt_Ratio_NetWorkingCapital
                 _bschart.ChartControl.Legends("Entity").TitleSeparator = LegendSeparatorStyle.Line
                 _bschart.ChartControl.Legends("Entity").TitleSeparatorColor = Color.Black
                 _bschart.ChartControl.Legends("Entity").Docking = Docking.Right
+                ' Each entity series made by the cross-table binding takes the styling set on
+                ' the Entity series, which holds no points and is then removed.
+                Dim serEntity As Series = _bschart.ChartControl.Series("Entity")
+                For Each ser As Series In _bschart.ChartControl.Series
+                    If ser IsNot serEntity Then
+                        ser.ChartType = serEntity.ChartType
+                        ser.IsValueShownAsLabel = serEntity.IsValueShownAsLabel
+                        ser.IsVisibleInLegend = serEntity.IsVisibleInLegend
+                        ser.CustomProperties = serEntity.CustomProperties
+                        ser.MarkerSize = serEntity.MarkerSize
+                        ser.MarkerColor = serEntity.MarkerColor
+                        ser.MarkerStyle = serEntity.MarkerStyle
+                        ser.XAxisType = serEntity.XAxisType
+                    End If
+                Next
+                _bschart.ChartControl.Series.Remove(serEntity)
                 ' The chart window is owned by this form but shown modeless. Each click opens a
                 ' new window.
                 _bschart.Show(Me)
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             ' This runs on success and on failure, so the wait cursor is always cleared.
             Cursor() = Cursors.Default
@@ -151,6 +168,7 @@ Public Class Rpt_Ratio_NetWorkingCapital
             Call pclsTrialBalance.gf_ProcessReportRatio(Nothing, objReport, cboFromPeriod, _
                                                         cboToPeriod, cboEntity, cboGroup, Nothing, Text, chkGroupResult.Checked, cboLevel, chkRemoveZero, False, intReportType, blnPercentage, 0)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             Cursor() = Cursors.Default
         End Try
