@@ -264,8 +264,8 @@ Public Class Trx_CustomReport_Detail
                     ' This inner Try lets the renumbering below still run if a removal throws.
                     Try
                         Dim i As Integer
-                        For i = 0 To .RowCount - 1
-                            If .Rows(i).Cells("RangeFrom").Value = "" Then
+                        For i = .RowCount - 1 To 0 Step -1
+                            If Not .Rows(i).IsNewRow AndAlso .Rows(i).Cells("RangeFrom").Value = "" Then
                                 .Rows.Remove(.Rows.Item(i))
                             End If
                         Next
