@@ -171,7 +171,7 @@ Public Class Trx_Ratio_Formula
                     ' during Load, so both must survive until save.
                     If Not pclsTrxRatio.gf_SaveRecord(intRatio, CStr(lblRatioDescription.Tag), CStr(lblRatioDescription.AccessibleDescription), cboRatioFrom.Text, cboRatioTo.Text) Then
                         FMergeBusiness.clsConnection.gf_RollbackTrans()
-                        Exit For
+                        Exit Sub
                     End If
 
                     intCount = intCount + 4
