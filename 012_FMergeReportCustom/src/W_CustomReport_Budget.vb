@@ -32,14 +32,16 @@ Public Class W_CustomReport_Budget
             Call pclsWCustomReport.Datatable()
 
             Dim bolValidateAllowView As Boolean
-            ' The access check runs after setup; if the user group lacks budget setup rights, the
-            ' form closes.
+            ' The access check runs after setup, or in the Catch when setup fails; if the user
+            ' group lacks budget setup rights, the form closes.
             bolValidateAllowView = clsData.gf_ValidateAllowViewForm("BudgetRptSetup", clsData.UserGroupId, False)
             If bolValidateAllowView = False Then
                 Me.Close()
             End If
 
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+            If clsData.gf_ValidateAllowViewForm("BudgetRptSetup", clsData.UserGroupId, False) = False Then Me.Close()
         End Try
     End Sub
 
