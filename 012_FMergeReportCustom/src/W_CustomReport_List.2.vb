@@ -13,7 +13,7 @@ Partial Public Class W_CustomReport_List
             txtReportCode.Tag = ""
             txtReportName.Text = ""
             ' Field lengths are applied before the grids and combos are initialised. The rights
-            ' check runs last, after every field has been reset.
+            ' check runs last, after every field has been reset, or in the Catch when a step fails.
             pclsWCustomReport.gf_SetMaxlength(Me, "Trx_Custom_Report_Main", Nothing)
             pclsWCustomReport.gf_IntializeForm(dgListReport, dgFormula, cboReportGroup, cboReportType, "")
             Me.rptPreview.RefreshReport()
@@ -23,7 +23,8 @@ Partial Public Class W_CustomReport_List
             If gf_ValidateAllowViewForm("CustomRptSetup", UserGroupId, False) = False Then Me.Close()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ObreRix")
+            If gf_ValidateAllowViewForm("CustomRptSetup", UserGroupId, False) = False Then Me.Close()
         End Try
     End Sub
 
@@ -237,7 +238,7 @@ Partial Public Class W_CustomReport_List
             pclsWCustomReport.gf_RetrieveRecord(dgFormula, txtReportCode.Tag, dtblExtra)
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ObreRix")
         Finally
             'To let control able to accept keypress
             dgFormula.Focus()
@@ -287,7 +288,8 @@ Partial Public Class W_CustomReport_List
             WizardStep0.IsCancel = True
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "ObreRix")
+            WizardCriteria.IsValidating = False
         End Try
     End Sub
 
