@@ -5,6 +5,11 @@ Partial Public Class W_CustomReport_Segmentation
 
     Private Sub W_CustomReport_Segmentation_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
+            'Check User Security
+            If FMergeBusiness.clsData.gf_ValidateAllowViewForm("CustSegmentRptSetup", FMergeBusiness.clsData.UserGroupId) = False Then
+                Me.Close()
+                Exit Sub
+            End If
 
             ' Code text and Tag are both cleared so that a reload starts with no earlier report
             ' code.
@@ -19,13 +24,9 @@ Partial Public Class W_CustomReport_Segmentation
             rptPreview.RefreshReport()
 
             pclsWCustomReport.Datatable()
-            'Check User Security
-            If FMergeBusiness.clsData.gf_ValidateAllowViewForm("CustSegmentRptSetup", FMergeBusiness.clsData.UserGroupId) = False Then
-                Me.Close()
-                Exit Sub
-            End If
 
         Catch ex As Exception
+            MsgBox(ex.Message, vbCritical, "ObreRix")
         End Try
     End Sub
 
@@ -53,7 +54,7 @@ Partial Public Class W_CustomReport_Segmentation
 
                 ' The flag holds the Yes/No answer to the delete prompt; answering No marks
                 ' validation as failed and deletes nothing.
-                bolHaveSelectItem = MsgBox(FMergeBusiness.clsError.resourcesError.GetString("DeleteCommon"), vbYesNo + vbCritical + vbQuestion, "ObreRix") = vbYes
+                bolHaveSelectItem = MsgBox(FMergeBusiness.clsError.resourcesError.GetString("DeleteCommon"), vbYesNo + vbQuestion, "ObreRix") = vbYes
                 If bolHaveSelectItem = True Then
                     ' Every row whose Select cell is ticked is handled, so several reports can be
                     ' deleted in one pass.
