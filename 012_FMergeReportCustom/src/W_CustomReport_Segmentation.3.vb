@@ -91,11 +91,11 @@ Partial Public Class W_CustomReport_Segmentation
         Try
             With pclsWCustomReport
                 ' This runs each time the page is reached from the information page. An exception
-                ' is ignored and the grid still gets focus.
+                ' is reported and the grid still gets focus.
                 .gf_RetrieveRecord(dgFormula, txtReportCode.Tag, dtblExtra)
             End With
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         Finally
             dgFormula.Focus()
         End Try
@@ -117,7 +117,8 @@ Partial Public Class W_CustomReport_Segmentation
             WizardStep0.NextTo(WizardCapitalExpenditure)
             WizardStep0.IsCancel = True
         Catch ex As Exception
-
+            WizardCriteria.IsValidating = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -146,11 +147,11 @@ Partial Public Class W_CustomReport_Segmentation
                 ' shows no message and stays on the page.
                 If .gf_ValidateBatchProcessUserSecurities("CustSegmentRptSetup") Then
                     If Not pclsWCustomReportSegment.gf_SaveRecord(dgFormula, "Segment", txtReportCode, txtReportName, dtblExtra, dgCapitalExpenditure, Me.Name) Then
-                        WizardCriteria.IsValidating = False
+                        WizardCapitalExpenditure.IsValidating = False
                         Exit Sub
                     End If
                 Else
-                    WizardCriteria.IsValidating = False
+                    WizardCapitalExpenditure.IsValidating = False
                     Exit Sub
                 End If
 
@@ -161,7 +162,8 @@ Partial Public Class W_CustomReport_Segmentation
             WizardStep0.NextTo(WizardPreview)
             WizardStep0.IsCancel = True
         Catch ex As Exception
-
+            WizardCapitalExpenditure.IsValidating = False
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -355,6 +357,21 @@ Partial Public Class W_CustomReport_Segmentation
     Private Sub dgFormula_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgFormula.RowsRemoved
         ' RowsAdded ignores its event args, so this renumbers every remaining row. For example,
         ' removing row 2 of 4 leaves rows numbered 1 to 3.
+        ' Extra range lines follow their rows: keys after the removed rows move down, and lines
+        ' of the removed rows are deleted.
+        If dtblExtra IsNot Nothing Then
+            Dim nRangeRow As Integer
+            For i As Integer = dtblExtra.Rows.Count - 1 To 0 Step -1
+                If dtblExtra.Rows(i).RowState <> Data.DataRowState.Deleted Then
+                    nRangeRow = CInt(dtblExtra.Rows(i).Item("RangeRow"))
+                    If nRangeRow > e.RowIndex + e.RowCount Then
+                        dtblExtra.Rows(i).Item("RangeRow") = nRangeRow - e.RowCount
+                    ElseIf nRangeRow > e.RowIndex Then
+                        dtblExtra.Rows(i).Delete()
+                    End If
+                End If
+            Next
+        End If
         Call dgFormula_RowsAdded(sender, Nothing)
     End Sub
 
@@ -416,7 +433,7 @@ Partial Public Class W_CustomReport_Segmentation
                                     ' state removes it from the collection at once. Going forwards
                                     ' would then skip the row that shifts into index i.
                                     For i As Integer = .Rows.Count - 1 To 0 Step -1
-                                        If .Rows(i).Item("RangeRow") = dgFormula.Rows(e.RowIndex).Cells("No").Value Then
+                                        If .Rows(i).RowState <> Data.DataRowState.Deleted AndAlso .Rows(i).Item("RangeRow") = dgFormula.Rows(e.RowIndex).Cells("No").Value Then
                                             .Rows(i).Delete()
                                         End If
                                     Next
