@@ -48,9 +48,8 @@ Partial Public Class W_CustomReport_Segmentation
             backgroundWorker1.Start()
             'end
             If pclsWCustomReport.gf_ValidateBatchProcessUserSecurities("CustSegmentRptSetup") = True Then
-                FolderBrowserDialog.ShowDialog(Me)
-                ' Any non-empty path compares greater than "", so an empty selection stops here.
-                If FolderBrowserDialog.SelectedPath > "" Then
+                ' A cancelled dialog or an empty selection stops here.
+                If FolderBrowserDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
                     strPath = FolderBrowserDialog.SelectedPath
                     DC = gclsError.gf_ErrorHandler("Do you want to export?", MessageBoxButtons.OKCancel, MessageBoxIcon.Information, True)
                     If DC = Windows.Forms.DialogResult.OK Then
@@ -93,6 +92,10 @@ Partial Public Class W_CustomReport_Segmentation
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            Application.DoEvents()
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
             Exit Sub
         End Try
     End Sub
@@ -125,6 +128,10 @@ Partial Public Class W_CustomReport_Segmentation
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            Application.DoEvents()
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
             Exit Sub
         End Try
     End Sub
