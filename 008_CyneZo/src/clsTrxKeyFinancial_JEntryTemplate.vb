@@ -139,9 +139,12 @@ Public Class clsTrxKeyFinancial_JEntryTemplate
 
             End With
 
+            gf_IntializeForm = True
             Exit Function
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_IntializeForm = False
         End Try
 
     End Function
@@ -219,7 +222,7 @@ Public Class clsTrxKeyFinancial_JEntryTemplate
 
     ''' <summary>
     ''' Returns False if another type 'J' template in the same group already has this code or
-    ''' description. An exception also returns False, but sets no error on the control.
+    ''' description. An exception is reported and also returns False.
     ''' </summary>
     Private Overloads Function gf_Validate(ByRef txtObj As FMerge_TextBox, ByRef iType As Integer, ByRef sFinJournalTemplateCode As String, ByRef ErrorProvider As ErrorProvider) As Boolean
 
@@ -287,6 +290,7 @@ Public Class clsTrxKeyFinancial_JEntryTemplate
             Exit Function
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             gf_Validate = False
         End Try
 
