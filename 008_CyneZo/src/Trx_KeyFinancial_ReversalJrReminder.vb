@@ -141,6 +141,8 @@ Public Class Trx_KeyFinancial_ReversalJrReminder
         Try
             Select Case e.ColumnIndex
                 Case 13      ' Process Reminder 
+                    ' A header click gives RowIndex -1 and does nothing.
+                    If e.RowIndex < 0 Then Exit Sub
 
                     If pclsTrxKeyFinancial_JEReminder.gf_ValidateBatchProcessUserSecurities() = False Then
                         Exit Sub
@@ -173,14 +175,6 @@ Public Class Trx_KeyFinancial_ReversalJrReminder
                         Exit Sub
                     End If
 
-
-                    ' The reminder row is deleted only after the audit entry succeeds, and before
-                    ' the reversal form opens. If dgResult is empty, the reminder is still gone
-                    ' and no form opens. Single quotes in the code are doubled to fit inside the
-                    ' SQL string literal.
-                    strSQLQuery = "DELETE FROM Trx_BI_KeyFinancial_Journal_Reminder WHERE Fin_BI_KeyFinan_Journal_Code='" & Replace(strKeyFinancial_JournalCode, "'", "''") & "'"
-
-                    Call gf_ExecuteDataset(strSQLQuery)
 
 
                     ' The hidden controls carry this row's group, entity, aggregate and main
@@ -224,6 +218,13 @@ Public Class Trx_KeyFinancial_ReversalJrReminder
                             'Call the Method By Reflection And Passing Paramaters
                             CallByName(frmObj, "gf_LoadWizardSegmentResult", CallType.Method, dgResult, IIf(cboGroup.Text <> "", cboGroup, cboEntitySec), dtpDate, txtAggregate.Text, False, True, strRemarks, IIf(cboEntitySec.Text <> "", True, False), "", "", False, False, txtAggregate3.Text)
 
+                            ' The reminder row is deleted only once the journal form has received
+                            ' the reversal lines. Single quotes in the code are doubled to fit
+                            ' inside the SQL string literal.
+                            strSQLQuery = "DELETE FROM Trx_BI_KeyFinancial_Journal_Reminder WHERE Fin_BI_KeyFinan_Journal_Code='" & Replace(strKeyFinancial_JournalCode, "'", "''") & "'"
+
+                            Call gf_ExecuteDataset(strSQLQuery)
+
                             ' This reminder form closes once the journal form has been loaded with
                             ' the reversal lines.
                             Me.Close()
@@ -237,7 +238,7 @@ Public Class Trx_KeyFinancial_ReversalJrReminder
             End Select
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
