@@ -818,6 +818,10 @@ Public Class Trx_SOPLInvtAdj
                 End If
             End With
         Catch ex As Exception
+            Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then
+                SplashFrom.LoadingCircle1.Active = False
+            End If
             gclsError.gf_ErrorHandler(ex, True)
             gf_LoadWizardResultBatch = ""
         End Try
