@@ -139,8 +139,11 @@ Public Class clsTrxBudget_JEntryTemplate
 
             End With
 
-        Catch ex As Exception
+            gf_IntializeForm = True
 
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_IntializeForm = False
         End Try
 
 
@@ -286,8 +289,8 @@ Public Class clsTrxBudget_JEntryTemplate
             End With
 
         Catch ex As Exception
-            ' A query failure returns False without marking the field or calling the error
-            ' handler, so the save is blocked with no message.
+            ' A query failure is reported and returns False, so the save is blocked.
+            gclsError.gf_ErrorHandler(ex, True)
             gf_Validate = False
 
         End Try
@@ -704,8 +707,8 @@ Public Class clsTrxBudget_JEntryTemplate
             End With
 
         Catch ex As Exception
-            ' A query failure returns False without marking the field or calling the error
-            ' handler, so the save is blocked with no message.
+            ' A query failure is reported and returns False, so the save is blocked.
+            gclsError.gf_ErrorHandler(ex, True)
             gf_Validate = False
         End Try
 

@@ -145,9 +145,11 @@ Public Class clsJournalEntryTemplate
 
             End With
 
+            gf_IntializeForm = True
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_IntializeForm = False
         End Try
 
     End Function
@@ -197,8 +199,11 @@ Public Class clsJournalEntryTemplate
                 .ReturnValue = "Description"
             End With
 
-        Catch ex As Exception
+            gf_IntializeForm = True
 
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_IntializeForm = False
         End Try
 
     End Function
