@@ -73,6 +73,28 @@ Public Class FMerge_InputTests
         Assert.False(num.Key("-"c))
     End Sub
 
+    Private Shared Sub Press(ByVal frm As Form, ByVal ParamArray names() As String)
+        For Each name As String In names
+            GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                .Invoke(frm.Controls.Find(name, True)(0), New Object() {EventArgs.Empty})
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Calculator_EqualsGivesTheTypedNumber_AndARunningTotalOfZeroKeepsItsOperator()
+        Using frm As New frmFmerge_NumberBox
+            frm.Controls.Find("txtCalculator", True)(0).Text = "0"
+            Press(frm, "btnSeven", "btnEqual")
+            Assert.Equal(7.0, frm.decTotal)
+        End Using
+        Using frm As New frmFmerge_NumberBox
+            frm.Controls.Find("txtCalculator", True)(0).Text = "0"
+            ' 5 - 5 - 3 + 1 = -2
+            Press(frm, "btnFive", "btnMinus", "btnFive", "btnMinus", "btnThree", "btnPlus", "btnOne", "btnEqual")
+            Assert.Equal(-2.0, frm.decTotal)
+        End Using
+    End Sub
+
     ' Xvfb runs without a window manager, so nothing names the active window that SendKeys
     ' types into; the test names it on the root window as a window manager would.
     <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
