@@ -212,8 +212,7 @@ Partial Public Class W_CustomReport_List
     Private Sub ImgBtnExport_Click(ByVal sender As System.Object) Handles ImgBtnExport.Click
         Try
             If pclsWCustomReport.gf_ValidateBatchProcessUserSecurities(pf_FormCode()) = False Then Exit Sub
-            FolderBrowserDialog.ShowDialog(Me)
-            If FolderBrowserDialog.SelectedPath = "" Then Exit Sub
+            If FolderBrowserDialog.ShowDialog(Me) <> Windows.Forms.DialogResult.OK OrElse FolderBrowserDialog.SelectedPath = "" Then Exit Sub
             If gclsError.gf_ErrorHandler("Do you want to export?", MessageBoxButtons.OKCancel, MessageBoxIcon.Information, True) <> Windows.Forms.DialogResult.OK Then Exit Sub
             stringName = InputBox("Please enter desired file name", "save As")
             If stringName = "" Then

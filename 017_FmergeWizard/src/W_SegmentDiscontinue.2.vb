@@ -116,9 +116,9 @@ Partial Public Class W_SegmentDiscontinue
             thread.Priority = System.Threading.ThreadPriority.Highest
             thread.IsBackground = True
             thread.Start()
-            FolderBrowserDialog.ShowDialog(Me)
-            ' An empty selected path skips the export, but the wizard still closes below.
-            If FolderBrowserDialog.SelectedPath > "" Then
+            ' A cancelled dialog or an empty selected path skips the export, but the wizard still
+            ' closes below.
+            If FolderBrowserDialog.ShowDialog(Me) = DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
                 Dim RptFileName As String = FolderBrowserDialog.SelectedPath
                 Dim result As DialogResult = pclsError.gf_ErrorHandler("Are you sure to export?", MessageBoxButtons.OKCancel, MessageBoxIcon.Information, True)
                 If result = DialogResult.OK Then
