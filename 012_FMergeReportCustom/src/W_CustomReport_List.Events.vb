@@ -230,7 +230,7 @@ Partial Public Class W_CustomReport_List
                 pclsWCustomReport.gf_ExportToExcel(dgFormula, False, FolderBrowserDialog.SelectedPath, cboReportType.Text("ParameterID"), stringName, dtblExtra)
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -245,7 +245,7 @@ Partial Public Class W_CustomReport_List
                 End If
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
         Finally
             Me.Cursor = Cursors.Default
         End Try
