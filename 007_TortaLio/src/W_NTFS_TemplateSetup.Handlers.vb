@@ -103,7 +103,7 @@ Partial Public Class W_NTFS_TemplateSetup
         ' Delete mode stays on this page: every ticked template is removed once the user agrees,
         ' and the list is reloaded.
         Dim blnHasCheck As Boolean = False
-        If MsgBox(clsError.resourcesError.GetString("DeleteCommon"), vbYesNo + vbCritical + vbQuestion, "ObreRix") = vbYes Then
+        If MsgBox(clsError.resourcesError.GetString("DeleteCommon"), vbYesNo + vbQuestion, "ObreRix") = vbYes Then
             For intRow As Integer = 0 To dgListReport.RowCount - 1
                 If dgListReport.Rows(intRow).Cells("Select").Value = True Then
                     blnHasCheck = True
