@@ -112,12 +112,14 @@ Public Class M_NTFS_CategoryType
         ' Set before asking so that tabpDetails_Leave, which can fire while the form closes, skips
         ' its own save prompt; it is cleared again below.
         iClickTime = 1
-        If FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             ' Yes routes through Save & Close, which closes only when the security and data checks
             ' pass.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = 0
         End If
-        mblnDirty = 0
         iClickTime = 0
     End Sub
 

@@ -412,11 +412,13 @@ Public Class M_NTFS_ConversionSubCat
         '-------------------------------------------------------------------------------
         Me.iClickTime = 1
         ' This overload takes the form itself, unlike the one in tabpDetails_Leave. Only a Yes
-        ' answer saves; any other answer goes straight on.
-        If clsData.gf_CloseForm(Me, Me.mblnDirty) = DialogResult.Yes Then
+        ' answer saves; only a No answer drops the changes.
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, Me.mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            Me.mblnDirty = clsData.Modified.No
         End If
-        Me.mblnDirty = clsData.Modified.No
         Me.iClickTime = 0
     End Sub
 

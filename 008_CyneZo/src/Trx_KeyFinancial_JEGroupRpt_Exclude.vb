@@ -400,11 +400,12 @@ Public Class Trx_KeyFinancial_JEGroupRpt_Exclude
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' Suppresses the save prompt in tabpDetails_Leave while this prompt runs.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = clsData.Modified.Saved
         End If
-
-        mblnDirty = clsData.Modified.Saved
 
         iClickTime = 0
     End Sub

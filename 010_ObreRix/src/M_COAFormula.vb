@@ -152,12 +152,14 @@ Public Class M_COAFormula
         ' ClickTime stays 1 for the whole close, including the nested save, and is cleared only
         ' afterwards.
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             ' Yes on the close prompt reuses Save and Close, which validates, saves and closes the
             ' form.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = CType(0, clsData.Modified)
         End If
-        mblnDirty = CType(0, clsData.Modified)
         ClickTime = 0
 
     End Sub

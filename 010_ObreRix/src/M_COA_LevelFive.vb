@@ -83,12 +83,14 @@ Public Class M_COA_LevelFive
         ' ClickTime = 1 tells tabpDetails_Leave to skip its own prompt while the close prompt is
         ' handled here. It is reset to 0 once the close flow ends.
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             ' A Yes here still goes through the OK/Cancel confirmation in the save handler, where
             ' Cancel discards the edits.
             tlbBsForm_ToolBarbtnSaveNNew_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = clsData.Modified.No
         End If
-        mblnDirty = clsData.Modified.No
         ClickTime = 0
     End Sub
     Private Sub DataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtL5Code.TextChanged, txtL5Desc.TextChanged

@@ -272,8 +272,9 @@ Public Class M_COA_LevelFour
         Select Case clsData.gf_CloseForm(Me, mblnDirty)
             Case DialogResult.Yes
                 tlbBsForm_ToolBarbtnSaveNClose_Click()
+            Case DialogResult.No
+                mblnDirty = Modified.No
         End Select
-        mblnDirty = Modified.No
         ' This is reset so later tab changes prompt again.
         ClickTime = 0
     End Sub

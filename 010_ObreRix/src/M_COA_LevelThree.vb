@@ -164,13 +164,15 @@ Public Class M_COA_LevelThree
         'close button code
         ClickTime = 1
 
-        If gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
 
             ' The form closes only if security and validation pass inside the save routine.
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = 0
         End If
 
-        mblnDirty = 0
         ClickTime = 0
 
     End Sub

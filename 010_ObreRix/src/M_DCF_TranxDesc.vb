@@ -123,11 +123,13 @@ Public Class M_DCF_TranxDesc
         ' below.
         iClickTime = 1
 
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            ' Cleared only when the user chose not to save, so those changes are not asked about again.
+            mblnDirty = clsData.Modified.No
         End If
-        ' Cleared whatever the answer, so the user is not asked about the same changes again.
-        mblnDirty = clsData.Modified.No
         iClickTime = 0
     End Sub
 

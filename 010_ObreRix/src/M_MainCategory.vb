@@ -85,12 +85,14 @@ Public Class M_MainCategory
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ClickTime = 1
-        If FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
-            ' This saves only if security and validation pass. Otherwise the form stays open,
-            ' although the dirty flag is still cleared below.
+        Dim dlgClose As Windows.Forms.DialogResult = FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
+            ' This saves only if security and validation pass. Otherwise the form stays open
+            ' with its changes still marked.
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = FMergeBusiness.clsData.Modified.NotModify
         End If
-        mblnDirty = FMergeBusiness.clsData.Modified.NotModify
         ClickTime = 0
     End Sub
 

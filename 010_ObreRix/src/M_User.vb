@@ -98,8 +98,9 @@ Public Class M_User
         Dim result As DialogResult = gf_CloseForm(Me, mblnDirty)
         If result = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf result = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.None
         End If
-        mblnDirty = Modified.None
         ClickTime = 0
     End Sub
 

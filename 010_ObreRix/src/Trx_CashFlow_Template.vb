@@ -672,11 +672,13 @@ Public Class Trx_CashFlow_Template
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' This suppresses the save prompt in tabpDetails_Leave while the close prompt is showing.
         Me.intClickTime = 1
-        If gf_CloseForm(Me, Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, Me.mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Cleared only when the user chose not to save.
+            Me.mblnDirty = Modified.No
         End If
-        ' The flag is cleared here whether or not the save succeeded.
-        Me.mblnDirty = Modified.No
         Me.intClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click

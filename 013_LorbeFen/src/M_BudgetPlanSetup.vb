@@ -94,12 +94,14 @@ Public Class M_BudgetPlanSetup
         ' ClickTime = 1 tells tabpDetails_Leave to skip its own prompt while the form closes, so
         ' the user is asked only once. It is reset to 0 below.
         ClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             'Save data to database
             Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            'display the transaction no modified
+            mblnDirty = Modified.Unmodified
         End If
-        'display the transaction no modified
-        mblnDirty = Modified.Unmodified
         ClickTime = 0
     End Sub
 

@@ -297,11 +297,13 @@ Public Class Trx_Budget_JEntry_Template
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         Me.intClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Cleared only when the user chose not to save.
+            mblnDirty = Modified.No
         End If
-        ' Cleared whatever the answer was, so no further unsaved-changes prompt follows.
-        mblnDirty = Modified.No
         Me.intClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnUp_Click() Handles tlbBsForm.ToolBarbtnUp_Click

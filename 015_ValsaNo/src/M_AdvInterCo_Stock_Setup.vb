@@ -297,10 +297,12 @@ Public Class M_AdvInterCo_Stock_Setup
         iClickTime = 1                                          '*04
         ' Yes goes through the full Save & Close path, including security and validation checks.
         ' If these fail, the form stays open.
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = clsData.Modified.NotModified
         End If
-        mblnDirty = clsData.Modified.NotModified
         iClickTime = 0                                          '*04
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click

@@ -107,14 +107,15 @@ subExit:
         iClickTime = 1
 
         ' Save before exiting?
-        If gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             'Call Save Function Here
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            ' The flag is cleared only when the user declines to save, which discards the changes
+            ' without asking again.
+            mblnDirty = clsData.Modified.No
         End If
-
-        ' The flag is cleared whatever the answer, so declining to save discards the changes
-        ' without asking again.
-        mblnDirty = clsData.Modified.No
 
         iClickTime = 0
 

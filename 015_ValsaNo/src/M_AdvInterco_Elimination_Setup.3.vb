@@ -160,12 +160,14 @@ Partial Public Class M_AdvInterco_Elimination_Setup
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' iClickTime stays True only while the close prompt and any save it starts are running.
         iClickTime = IntegrityFlag.True
-        If gf_CloseForm(Me, mblnDirty) = MsgBoxResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = MsgBoxResult.Yes Then
             ' Answering Yes goes through Save and Close, so the form still closes only if
             ' validation passes.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = MsgBoxResult.No Then
+            mblnDirty = IntegrityFlag.False
         End If
-        mblnDirty = IntegrityFlag.False
         iClickTime = IntegrityFlag.False
     End Sub
 

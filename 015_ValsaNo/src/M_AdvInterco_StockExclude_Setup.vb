@@ -165,11 +165,12 @@ Public Class M_AdvInterco_StockExclude_Setup
         ' A value of 1 makes tabpDetails_Leave skip its own save prompt while this close is
         ' handled. It is reset to 0 afterwards.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = 0
         End If
-
-        mblnDirty = 0
         iClickTime = 0
 
     End Sub

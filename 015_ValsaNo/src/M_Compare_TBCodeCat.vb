@@ -300,11 +300,13 @@ Public Class M_Compare_TBCodeCat
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' Cleared again after the prompt, so later tab changes prompt as usual.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' The form is marked unchanged only when the user chose not to save.
+            mblnDirty = clsData.Modified.Unchanged
         End If
-        ' The form is marked unchanged whatever the answer, so no later handler asks again.
-        mblnDirty = clsData.Modified.Unchanged
         iClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnUp_Click() Handles tlbBsForm.ToolBarbtnUp_Click

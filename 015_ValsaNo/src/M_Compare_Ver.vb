@@ -238,9 +238,10 @@ Public Class M_Compare_Ver
         ' anything is saved.
         If iDialogRes = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf iDialogRes = DialogResult.No Then
+            'UnDirty Form
+            mblnDirty = clsData.Modified.No
         End If
-        'UnDirty Form
-        mblnDirty = clsData.Modified.No
         iClickTime = 0
     End Sub
 

@@ -405,13 +405,14 @@ Public Class M_DCF_Category
         iClickTime = 1
 
         ' Pop up message if data change
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Reset only when the user chose not to save, so later prompts raised while the form
+            ' closes do not ask again.
+            mblnDirty = clsData.Modified.UNCHANGED
         End If
-
-        ' Reset whatever the answer, so later prompts raised while the form closes do not ask
-        ' again.
-        mblnDirty = clsData.Modified.UNCHANGED
 
         iClickTime = 0
     End Sub

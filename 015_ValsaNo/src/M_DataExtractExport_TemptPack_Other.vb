@@ -190,12 +190,14 @@ Public Class M_DataExtractExport_TemptPack_Other
         ' While this is 1, tabpDetails_Leave exits at once, so it does not raise its own save
         ' prompt while this close prompt runs.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             'If user press button yes then save and close window
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            'after user press button close then set mblnModefied to false
+            mblnDirty = Modified.Unchange
         End If
-        'after user press button close then set mblnModefied to false
-        mblnDirty = Modified.Unchange
         iClickTime = 0
     End Sub
 

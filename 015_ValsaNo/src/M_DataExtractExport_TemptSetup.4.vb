@@ -107,13 +107,14 @@ Partial Public Class M_DataExtractExport_TemptSetup
         intClickTime = 1
 
         ' Yes saves through Save & Close; if validation fails there, the form stays open.
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
 
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Dirty is cleared only when the user chose not to save.
+            mblnDirty = clsData.Modified.NotDirty
         End If
-
-        ' Dirty is cleared whatever answer was given.
-        mblnDirty = clsData.Modified.NotDirty
         intClickTime = 0
 
     End Sub

@@ -164,11 +164,13 @@ Public Class M_Interco_OffSetExclude_Setup
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' Held at 1 only while the close prompt and save run. It is reset below on every path.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Reset only when the user chose not to save.
+            mblnDirty = clsData.Modified.UnModified
         End If
-        ' Reset whatever the answer, so later checks start clean.
-        mblnDirty = clsData.Modified.UnModified
         iClickTime = 0
     End Sub
 

@@ -256,12 +256,14 @@ Public Class M_Interco_TaxRate_Setup
         ' While this is 1, tabpDetails_Leave skips its own prompt, so the user is not asked twice
         ' during close.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = System.Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As System.Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = System.Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = System.Windows.Forms.DialogResult.No Then
+            ' This is cleared only when the user chose not to save, so a later close does not prompt
+            ' again for the same edits.
+            mblnDirty = clsData.Modified.NoChange
         End If
-        ' This is cleared whatever the answer, so a later close does not prompt again for the same
-        ' edits.
-        mblnDirty = clsData.Modified.NoChange
         iClickTime = 0
     End Sub
 

@@ -96,8 +96,9 @@ Public Class M_RJE_Setup_Group
         ' Raised while the close prompt runs so that tabpDetails_Leave skips its own save prompt;
         ' reset to 0 once the close handling ends.
         iClickTime = 1
-        If FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then Call Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = FMergeBusiness.clsData.Modified.gbSaved
+        Dim dlgClose As Windows.Forms.DialogResult = FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then Call Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
+        If dlgClose = Windows.Forms.DialogResult.No Then mblnDirty = FMergeBusiness.clsData.Modified.gbSaved
         iClickTime = 0
     End Sub
 

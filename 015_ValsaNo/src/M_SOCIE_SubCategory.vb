@@ -252,12 +252,13 @@ Public Class M_SOCIE_SubCategory
         ' the tab during closing, does not show a second save prompt.
         iClickTime = 1
 
-        If DralaNorBusiness.clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = DralaNorBusiness.clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            ' Reset only when the user chose not to save.
+            mblnDirty = DralaNorBusiness.clsData.Modified.NotDirty
         End If
-
-        ' Reset whatever the answer, so nothing is reported as pending after the prompt.
-        mblnDirty = DralaNorBusiness.clsData.Modified.NotDirty
 
         iClickTime = 0
     End Sub

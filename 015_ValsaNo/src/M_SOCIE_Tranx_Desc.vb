@@ -246,8 +246,9 @@ Public Class M_SOCIE_Tranx_Desc
         ' Set before gf_CloseForm so tabpDetails_Leave stays quiet while the save prompt and the
         ' close run.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = System.Windows.Forms.DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = clsData.Modified.isNotDirty
+        Dim dlgClose As System.Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = System.Windows.Forms.DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
+        If dlgClose = System.Windows.Forms.DialogResult.No Then mblnDirty = clsData.Modified.isNotDirty
         iClickTime = 0
     End Sub
 

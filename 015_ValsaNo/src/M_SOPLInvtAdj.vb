@@ -125,11 +125,13 @@ Public Class M_SOPLInvtAdj
         ' Raised while the close prompt runs so tabpDetails_Leave skips its own prompt when the
         ' form closes; it is lowered again at the end of this handler.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Cleared only when the user chose not to save.
+            mblnDirty = Modified.No
         End If
-        ' Cleared whatever the answer, so later leave or close checks do not prompt again.
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
 

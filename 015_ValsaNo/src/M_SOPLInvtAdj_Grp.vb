@@ -175,12 +175,13 @@ Public Class M_SOPLInvtAdj_Grp
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, Me.mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' The flag is cleared only when the user chose not to save.
+            Me.mblnDirty = 0
         End If
-        ' The flag is cleared whatever the answer, so anything that runs while closing sees no
-        ' pending changes.
-        Me.mblnDirty = 0
 
         iClickTime = 0
     End Sub

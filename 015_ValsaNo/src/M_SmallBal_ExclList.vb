@@ -346,13 +346,14 @@ Public Class M_SmallBal_ExclList
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         iClickTime = 1
 
-        ' Yes saves and closes. Any other answer still clears the dirty flag.
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        ' Yes saves and closes. Only No clears the dirty flag.
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            'Set dirty to false
+            mblnDirty = clsData.Modified.No
         End If
-
-        'Set dirty to false
-        mblnDirty = clsData.Modified.No
 
         iClickTime = 0
     End Sub

@@ -571,12 +571,13 @@ Public Class M_XBRL_Linkage_OCI
             ' Set before prompting so tabpDetails_Leave, which can fire while the form closes,
             ' does not prompt again.
             iClickTime = 1
-            If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+            Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+            If dlgClose = Windows.Forms.DialogResult.Yes Then
                 tlbBsForm_ToolBarbtnSaveNClose_Click()
+            ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+                ' Reset only when the user chose not to save.
+                mblnDirty = 0
             End If
-
-            ' Reset whatever the answer, including when the save failed validation.
-            mblnDirty = 0
             iClickTime = 0
 
         End Sub

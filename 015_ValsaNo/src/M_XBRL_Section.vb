@@ -213,11 +213,12 @@ Public Class M_XBRL_Section
 
         ' If there are unsaved edits and the user answers Yes, the record is saved and the form
         ' closed through Save and Close.
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.No
         End If
-
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
 

@@ -122,12 +122,13 @@ Public Class M_XBRL_Set
         ' Marks the close as in progress so that tabpDetails_Leave, which fires as the form
         ' closes, skips its own unsaved-changes prompt. gf_CloseForm has already asked.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' The flag is cleared only when the user chose not to save.
+            mblnDirty = Modified.No
         End If
-        ' The flag is cleared whatever the answer, so the form can close without being asked
-        ' again.
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click

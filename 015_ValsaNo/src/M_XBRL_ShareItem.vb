@@ -114,12 +114,14 @@ Public Class M_XBRL_ShareItem
         ' While this is 1, tabpDetails_Leave returns early, so closing does not prompt about
         ' unsaved changes a second time.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             ' SaveNClose closes the form only if validation passes, so a failed validation leaves
             ' it open.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click

@@ -164,12 +164,14 @@ Public Class M_XBRL_SubCategory
         ' Closing fires tabpDetails_Leave, so iClickTime is held at 1 for this call to stop that
         ' handler from showing its own save prompt as well.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             ' A Yes answer saves through the Save and Close path, and the form stays open if
             ' validation fails there.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
 

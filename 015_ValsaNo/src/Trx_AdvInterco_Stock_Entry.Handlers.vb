@@ -117,10 +117,12 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' While closing, iClickTime is 1, so tabpDetails_Leave does not offer a second prompt.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = clsData.Modified.Saved
         End If
-        mblnDirty = clsData.Modified.Saved
         iClickTime = 0
     End Sub
 

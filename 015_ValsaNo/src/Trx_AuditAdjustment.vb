@@ -397,10 +397,12 @@ Partial Public Class Trx_AuditAdjustment
         ' Held at 1 while the close prompt and the save run, because both can make the details tab
         ' lose focus. It goes back to 0 afterwards.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = clsData.Modified.Unmodified
         End If
-        mblnDirty = clsData.Modified.Unmodified
         iClickTime = 0
 
 

@@ -368,9 +368,10 @@ Public Class Trx_AuditAdjustment_Template
         ' Set before gf_CloseForm so that leaving the details tab during close does not prompt a
         ' second time. It is reset to 0 afterwards so normal tab switches prompt again.
         intClickTime = 1
-        ' A Yes answer saves and closes. mblnDirty is reset afterwards whatever the outcome.
-        If gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = False
+        ' A Yes answer saves and closes. mblnDirty is reset only on a No answer.
+        Dim dlgClose As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
+        If dlgClose = DialogResult.No Then mblnDirty = False
         intClickTime = 0
     End Sub
 

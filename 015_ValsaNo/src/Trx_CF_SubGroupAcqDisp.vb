@@ -439,10 +439,12 @@ Public Class Trx_CF_SubGroupAcqDisp
         ' While iClickTime is 1, tabpDetails_Leave returns early, so closing does not also raise
         ' its save prompt.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = clsData.Modified.No
         End If
-        mblnDirty = clsData.Modified.No
         iClickTime = 0
     End Sub
 

@@ -252,10 +252,11 @@ Partial Public Class Trx_CashFlow_Extra_Entry
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' iClickTime is 1 only while the close prompt and any save it triggers are running.
         iClickTime = 1
-        ' Answering Yes saves and closes through Save and Close. The dirty flag is then cleared
-        ' whatever the answer was.
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = clsData.Modified.Unmodified
+        ' Answering Yes saves and closes through Save and Close. The dirty flag is cleared only
+        ' when the answer was No.
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
+        If dlgClose = Windows.Forms.DialogResult.No Then mblnDirty = clsData.Modified.Unmodified
         iClickTime = 0
     End Sub
 

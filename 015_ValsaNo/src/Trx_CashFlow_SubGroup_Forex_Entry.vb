@@ -618,10 +618,12 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
         ' own save prompt.
         iClickTime = 1
         'Check dirty before close
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = clsData.Modified.NotDirty
         End If
-        mblnDirty = clsData.Modified.NotDirty
         iClickTime = 0
     End Sub
 

@@ -66,12 +66,14 @@ Partial Public Class Trx_Compare_Tool
         ' iClickTime stays Yes only while this handler runs and is set back to No at its end.
         iClickTime = clsData.Modified.Yes
         ' Đóng                   
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
            ' A Yes answer reuses the save-and-close handler, so the same security check,
            ' validation and save apply, and the form closes only if that save succeeds.
            tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = clsData.Modified.No
         End If
-        mblnDirty = clsData.Modified.No
         iClickTime = clsData.Modified.No
     End Sub
 

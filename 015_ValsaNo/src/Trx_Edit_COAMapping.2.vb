@@ -67,14 +67,15 @@ Partial Public Class Trx_Edit_COAMapping
         'after clicking on X in top right corner
         iClickTime = 1
 
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             'Ask to Save Record (Data changed)
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            'To resolve bug where the grid skip to the last row 
+            'after clicking on X in top right corner
+            mblnDirty = clsData.Modified.DIRTY_NO
         End If
-
-        'To resolve bug where the grid skip to the last row 
-        'after clicking on X in top right corner
-        mblnDirty = clsData.Modified.DIRTY_NO
         ' Reset so that later tab changes are handled normally again.
         iClickTime = 0
 

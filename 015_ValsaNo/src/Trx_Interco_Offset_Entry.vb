@@ -510,11 +510,13 @@ Public Class Trx_Interco_Offset_Entry
         ' While closing, iClickTime is 1, so tabpDetails_Leave returns early instead of offering a
         ' second save prompt. FormClosed also sets it back to 0.
         iClickTime = 1
-        If FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' The dirty flag is cleared only when the user chose not to save.
+            mblnDirty = clsData.Modified.None
         End If
-        ' The dirty flag is cleared whether or not the save ran or succeeded.
-        mblnDirty = clsData.Modified.None
         iClickTime = 0
     End Sub
 

@@ -105,12 +105,14 @@ Public Class Trx_OCIDescription
         ' ClickTime is 1 only while this handler runs, so tabpDetails_Leave skips its own save
         ' prompt instead of asking a second time as the form closes.
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             ' A Yes answer saves through the Save and Close path, which closes the form only when
             ' validation passes.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = clsData.Modified.No
         End If
-        mblnDirty = clsData.Modified.No
         ClickTime = 0
     End Sub
 

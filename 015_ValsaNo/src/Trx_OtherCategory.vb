@@ -156,13 +156,14 @@ Public Class Trx_OtherCategory
         ClickTime = 1
 
         ' On Yes the record is saved through SaveNClose, which closes only if validation passes.
-        ' On any other answer the form is left to gf_CloseForm.
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        ' On any other answer the form is left to gf_CloseForm; only No clears the flag.
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            ' Reset only when the user chose not to save.
+            mblnDirty = clsData.Modified.No 'Reset Form Dirty Flag
         End If
-
-        ' Reset whatever the answer, so a later Leave or close sees no pending changes.
-        mblnDirty = clsData.Modified.No 'Reset Form Dirty Flag
         'After handle is finished, set the value back to 0
         ClickTime = 0
     End Sub

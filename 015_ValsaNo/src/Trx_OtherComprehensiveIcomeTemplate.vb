@@ -310,11 +310,12 @@ Public Class Trx_OtherComprehensiveIcomeTemplate
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
 
         intClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = clsData.Modified.No
         End If
-
-        mblnDirty = clsData.Modified.No
         intClickTime = 0
     End Sub
 

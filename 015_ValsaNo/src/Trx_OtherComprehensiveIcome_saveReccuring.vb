@@ -68,12 +68,14 @@ Public Class Trx_OtherComprehensiveIcome_saveReccuring
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' A Yes answer to the unsaved-changes prompt runs the same save path as Save and Close.
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
 
             tlbBsForm_ToolBarbtnSaveNClose_Click()
 
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = 0
         End If
-        mblnDirty = 0
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click

@@ -181,11 +181,13 @@ Public Class Trx_OtherSubCategory
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, Me.mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Runs only when the user chose not to save.
+            Me.mblnDirty = clsData.Modified.match
         End If
-        ' Runs whether or not the save succeeded.
-        Me.mblnDirty = clsData.Modified.match
         ClickTime = 0
     End Sub
 

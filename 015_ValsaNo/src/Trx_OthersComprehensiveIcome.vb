@@ -543,8 +543,9 @@ Public Class Trx_OthersComprehensiveIcome
         ' iClickTime is raised during the prompt so tabpDetails_Leave does not ask again, then
         ' cleared afterwards.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = clsData.Modified.No
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
+        If dlgClose = DialogResult.No Then mblnDirty = clsData.Modified.No
         iClickTime = 0
     End Sub
 

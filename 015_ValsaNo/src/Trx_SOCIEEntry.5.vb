@@ -143,14 +143,15 @@ Partial Public Class Trx_SOCIEEntry
         iClickTime = 1
         ' iClickTime marks that a close is in progress. It is set before the prompt and reset to 0
         ' only after any save has run.
-        If gf_CloseForm(Me, mblnDirty) = MsgBoxResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = MsgBoxResult.Yes Then
             ' Yes takes the Save and Close path, which repeats the security check and validation
             ' before saving.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = MsgBoxResult.No Then
+            ' The dirty flag is cleared only when the user chose not to save.
+            mblnDirty = clsData.Modified.No
         End If
-        ' The dirty flag is cleared whatever the user answered, so the form does not ask again
-        ' while closing.
-        mblnDirty = clsData.Modified.No
         iClickTime = 0
     End Sub
 

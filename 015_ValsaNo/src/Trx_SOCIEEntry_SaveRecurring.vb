@@ -60,10 +60,12 @@ Partial Public Class Trx_SOCIEEntry_SaveRecurring
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' Answering Yes saves through the same path as Save and Close.
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.Unmodified
         End If
-        mblnDirty = Modified.Unmodified
     End Sub
 
     ''' <summary>

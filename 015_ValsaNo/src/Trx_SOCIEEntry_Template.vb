@@ -822,8 +822,9 @@ Public Class Trx_SOCIEEntry_Template
         ' intClickTime blocks tabpDetails_Leave from prompting while the close prompt is open. It
         ' is reset afterwards in case the user cancels.
         intClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then Call tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = clsData.Modified.NoForm
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        If dlgClose = Windows.Forms.DialogResult.No Then mblnDirty = clsData.Modified.NoForm
         intClickTime = 0
     End Sub
 

@@ -452,10 +452,12 @@ Public Class Trx_SOPLInvtAdj
         iClickTime = 1
         ' Yes means the user wants to save first. iClickTime is 1 for the duration, so the details
         ' tab Leave does not ask again.
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.NoChanged
         End If
-        mblnDirty = Modified.NoChanged
         iClickTime = 0
     End Sub
 

@@ -575,10 +575,12 @@ Public Class Trx_TBRawData_OBTBEntry
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' Marks that a close is in progress so tabpDetails_Leave does not prompt a second time.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
 

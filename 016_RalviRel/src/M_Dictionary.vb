@@ -277,9 +277,10 @@ Public Class M_Dictionary
             tlbBsForm_ToolBarbtnSaveNClose_Click()
             ' update the record info
 
-        End If
+        ElseIf intResponse = MsgBoxResult.No Then
 
-        mblnDirty = Modified.No
+            mblnDirty = Modified.No
+        End If
 
         iClickTime = 0
 

@@ -82,9 +82,8 @@ Public Class Trx_DisSeg_Assets
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
 
-        ' Answering Yes clears the dirty flag and saves; if validation fails, the form stays open.
+        ' Answering Yes saves; if validation fails, the form stays open with its changes marked.
         If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
-            mblnDirty = clsData.Modified.UnModify
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
         End If
 
