@@ -63,6 +63,7 @@ Public Class M_NTFS_CategoryType
                 .gf_ClearForm(Me)
 
                 sFinCategoryTypeCode = ""
+                iDeleteDirty = 0
                 mblnDirty = 0
                 tabInfomation.SelectTab("tabpSummary")
             End If

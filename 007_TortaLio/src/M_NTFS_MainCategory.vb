@@ -105,6 +105,7 @@ Public Class M_NTFS_MainCategory
                         pf_ClearForm()
 
                         sFinMainCategoryCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = False
 
                         tabInfomation.SelectTab("tabpSummary")

@@ -69,6 +69,7 @@ Public Class M_NTFS_Section
                         .gf_IntializeForm(dgvSummary)
                         .gf_ClearForm(Me)
                         sFinNotesSectionCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = Modified.No
 
                         tabInfomation.SelectTab("tabpSummary")

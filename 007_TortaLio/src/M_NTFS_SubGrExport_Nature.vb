@@ -320,6 +320,7 @@ Public Class M_NTFS_SubGrExport_Nature
                     bIsLoadForm = True
                     pclsMNTFSSubGrExportNature.gf_IntializeForm(dgvSummary, cboTemplate, cboNTFSConversion, dgvDetails)
                     bIsLoadForm = False
+                    iDeleteDirty = 0
                     mblnDirty = Modified.No
                     ' After a delete the detail tab holds no record, so the summary is shown.
                     tabInfomation.SelectTab("tabpSummary")

@@ -149,6 +149,7 @@ Partial Public Class M_NTFS_TemplatePlan
             ClearForm()
 
             .gf_IntializeForm(dgvSummary)
+            iDeleteDirty = 0
             mblnDirty = Modified.clear
             tabInfomation.SelectTab("tabpSummary")
             txtTemplatePlanCode.Focus()

@@ -265,6 +265,7 @@ Public Class Trx_NTFSV2_SubGrp_Comment
                         If .gf_DeleteRecord(sFinCode, 0, False, Me.Name) = True Then
                             ClearForm()
                             .gf_IntializeForm(dgvSummary, dgvDetails, cboGroup, lblPeriod, cboPeriod, cboTemplate)
+                            iDeleteDirty = 0
                             mblnDirty = clsData.Modified.UnSaved
                             Me.tabInfomation.SelectTab("tabpSummary")
                             cboGroup.Focus()

@@ -91,6 +91,7 @@ Public Class M_BI_ReportingGroup
                         If .gf_DeleteRecord(sFinCode, True, Me.Name) Then
                             ClearForm()
                             .gf_IntializeForm(dgvSummary)
+                            iDeleteDirty = 0
                             mblnDirty = clsData.Modified.NoAction
                             Me.tabInfomation.SelectTab("tabpSummary")
                             txtReportingGroupCode.Focus()

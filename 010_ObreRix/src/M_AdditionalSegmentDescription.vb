@@ -86,6 +86,7 @@ Public Class M_AdditionalSegmentDescription
                             .gf_IntializeForm(dgvSummary, cboHeader, cboTypeOfAccount)
                             .gf_ClearForm(Me)
                             sFinSegmentInfoTranDescCode = ""
+                            DeleteDirty = 0
                             mblnDirty = False
                             tabInfomation.SelectTab("tabpSummary")
                         End If

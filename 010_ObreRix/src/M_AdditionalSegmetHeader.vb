@@ -84,6 +84,7 @@ Public Class M_AdditionalSegmetHeader
                             .gf_IntializeForm(dgvSummary)
                             .gf_ClearForm(Me)
                             sFinSegmentInfoHeaderCode = ""
+                            DeleteDirty = Modified.No
                             mblnDirty = Modified.No
                             tabInfomation.SelectTab("tabpSummary")
                         End If

@@ -115,6 +115,7 @@ Public Class M_COAFormula
             pclsCOAFormula.gf_IntializeForm(dgvSummary, cboGroup, cboEntity, cboCOALevelOne)
             pclsCOAFormula.gf_ClearForm(Me)
             sFinCode = ""
+            DeleteDirty = 0
             mblnDirty = CType(0, clsData.Modified)
             tabInfomation.SelectTab("tabpSummary")
 

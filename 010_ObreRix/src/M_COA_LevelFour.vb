@@ -221,6 +221,7 @@ Public Class M_COA_LevelFour
                     pclsCOA_LevelFour.gf_ClearForm(Me)
                     sFinCode = ""
                     sFinCOACopyCode = ""
+                    DeleteDirty = 0
                     mblnDirty = Modified.No
                     tabInfomation.SelectTab("tabpSummary")
                 Else

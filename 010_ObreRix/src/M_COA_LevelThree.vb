@@ -103,6 +103,7 @@ Public Class M_COA_LevelThree
                         sFinCopyCode = ""
                         sCOALevelTwoCode = ""
                         sFinCOALevelTwoCode = "0"
+                        DeleteDirty = 0
                         mblnDirty = 0
                         Me.tabInfomation.SelectTab("tabpSummary")
 

@@ -74,6 +74,7 @@ Public Class M_DCF_TranxDesc
                 Call .gf_IntializeForm(dgvSummary)
                 Call .gf_ClearForm(Me)
                 sFinCode = ""
+                iDeleteDirty = clsData.Modified.No
                 mblnDirty = clsData.Modified.No
                 Me.tabInfomation.SelectTab("tabpSummary")
             End If

@@ -304,6 +304,7 @@ Partial Public Class M_Entity
                         ' reinitialized, matching the save-and-new path.
                         ClearForm()
                         sFinEntityMainCode = ""
+                        DeleteDirty = 0
 
                         chkLockUnselectVisibility(False)
 

@@ -45,6 +45,7 @@ Public Class M_MainCategory
                         Call .gf_IntializeForm(dgvSummary)
                         Call .gf_ClearForm(Me)
                         sFinMainCategoryCode = ""
+                        DeleteDirty = 0
                         mblnDirty = FMergeBusiness.clsData.Modified.NotModify
                         tabInfomation.SelectTab("tabpSummary")
                     End If

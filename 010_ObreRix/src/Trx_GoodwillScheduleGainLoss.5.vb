@@ -129,6 +129,7 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
                             ClearForm()
                             .gf_IntializeGainLossForm(dgvSummary, cboEntity, cboType, cboWriteOff, cboReserve, cboOtherGoodwill, cboPiecemealGoodwill, _
                                                 cboInvestmentAssociates, cboMI_PL, cboPMDispInvestmentSubsi, cboRemainRemeasureGainLoss)
+                            iDeleteDirty = 0
                             ' The cleared form holds no unsaved data, so the modified flag is
                             ' reset.
                             mblnDirty = clsData.Modified.No

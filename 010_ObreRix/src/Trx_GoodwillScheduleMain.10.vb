@@ -34,6 +34,7 @@ Partial Public Class Trx_GoodwillScheduleMain
                             .gf_ClearForm(CType(Me, System.Windows.Forms.Form))
                             ClearForm()
                             .gf_IntializeForm(dgvSummary, cboEntity, cboType, cboGoodwill, cboMI, cboMIEx, cboEx, cboInvAss, cboInvComp, cboMIMeasureFairValue, cboMIArising, cboInvestmentAssociatesJVEquity, cboGainRossAssociates, cboPMDispGoodwill, cboResult5MI, cboWriteOff, cboReserve, cboOtherGoodwill, cboMI_PL)
+                            iDeleteDirty = 0
                             ' Reset after the form is cleared, so the empty form does not count as
                             ' modified.
                             mblnDirty = clsData.Modified.NotDirty

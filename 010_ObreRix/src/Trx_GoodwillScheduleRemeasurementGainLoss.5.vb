@@ -21,6 +21,7 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
                             ' schedule's values.
                             .gf_ClearForm(Me) : ClearForm()
                             .gf_IntializeRemeasurementGainLossForm(dgvSummary, cboEntity, cboType, cboWriteOff, cboReserve, cboOtherGoodwill, cboMI_PL, cboOtherIncome, cboAccImpairment, cboInvestmentAssociates, cboFairValueGainLoss, cboShareOfResult, cboInvComp, cboOCIAccCode, cboInvestmentSubsidiary, cboShareOfTax, cboOthOtherIncome, cboOthInvestmentAssociates, cboOthInvestmentSubsidiary)
+                            iDeleteDirty = 0
                             ' The screen returns to the details tab after a delete.
                             mblnDirty = False : tabInfomation.SelectTab("tabpDetails")
                         End If

@@ -44,6 +44,7 @@ Public Class M_BudgetPlanSetup
                         .gf_DeleteRecord(sFinCode, Me.Name)
                         .gf_IntializeForm(dgvSummary, txtCode, txtDescription)
                         .gf_ClearForm(Me)
+                        DeleteDirty = 0
                         'display the no modified
                         mblnDirty = Modified.Unmodified
                         'Display the summary tab

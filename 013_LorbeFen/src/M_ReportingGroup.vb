@@ -70,6 +70,7 @@ Public Class M_ReportingGroup
                         If .gf_DeleteRecord(sFinCode, True, Me.Name) = True Then
                             ClearForm()
                             .gf_IntializeForm(dgvSummary)
+                            DeleteDirty = 0
                             mblnDirty = False
                             tabInfomation.SelectTab("tabpSummary")
                             txtReportingGroupCode.Focus()

@@ -134,6 +134,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                     ' The codes are cleared so the form no longer points to the deleted record.
                     sInterCoCode = ""
                     sInterCoCopyCode = ""
+                    iDeleteDirty = 0
                     ' The modified flag is reset after clearing, because clearing fires handlers
                     ' that mark the form as changed.
                     mblnDirty = clsData.Modified.NotModify

@@ -35,6 +35,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                             ' copy waiting to be loaded.
                             sInterCoCode = ""
                             sInterCoCopyCode = ""
+                            iDeleteDirty = IntegrityFlag.False
                             mblnDirty = IntegrityFlag.False
                             Call TabEntityCOASelection.SelectTab("TabpSetting")
                             Call tabInfomation.SelectTab("tabpSummary")

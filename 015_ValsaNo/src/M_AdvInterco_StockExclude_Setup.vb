@@ -72,6 +72,7 @@ Public Class M_AdvInterco_StockExclude_Setup
                         bIsFormLoad = False
                         sInterCoCode = ""
                         sInterCoCopyCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = 0
                         TabEntityCOASelection.SelectTab("TabEntityExclude")
                         tabInfomation.SelectTab("tabpSummary")

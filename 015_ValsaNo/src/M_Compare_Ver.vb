@@ -148,6 +148,7 @@ Public Class M_Compare_Ver
 
                     ' Add new an row
                     sFinCode = ""
+                    iDeleteDirty = 0
 
                     'UnDirty Form
                     mblnDirty = clsData.Modified.No

@@ -186,6 +186,7 @@ Partial Public Class M_DataExtractExport_TemptSetup
                             Exit Sub
                         End If
 
+                        iDeleteDirty = 0
                         mblnDirty = clsData.Modified.NotDirty
                         ' The details are now blank, so the summary tab is shown.
                         tabInfomation.SelectTab("tabpSummary")

@@ -56,6 +56,7 @@ Public Class M_Interco_OffSetExclude_Setup
 
                         sInterCoCode = ""
                         sInterCoCopyCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = clsData.Modified.UnModified
                         TabEntityCOASelection.SelectTab("TabEntityExclude")
                         tabInfomation.SelectTab("tabpSummary")

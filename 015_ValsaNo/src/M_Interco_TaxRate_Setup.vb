@@ -241,6 +241,7 @@ Public Class M_Interco_TaxRate_Setup
                         ClearForm()
                         objInterco_TaxRate_Setup.gf_IntializeForm(dgvSummary)
                         objInterco_TaxRate_Setup.gf_IntializeForm(dgvDetail, dsPeriod)
+                        iDeleteDirty = 0
                         mblnDirty = clsData.Modified.NoChange
                         tabInfomation.SelectTab("tabpSummary")
                         txtCode.Focus()

@@ -104,6 +104,7 @@ Public Class M_InvTran_AgrCode_Setup
             If .gf_DeleteRecord(sFinCode, Me.Name) Then
                 ClearForm()
                 .gf_IntializeForm(Me.dgvSummary)
+                iDeleteDirty = 0
                 mblnDirty = Modified.No
                 tabInfomation.SelectTab("tabpSummary")
                 txtDescription.Focus()

@@ -82,6 +82,7 @@ Public Class M_RJE_Setup_Group
                         If .gf_DeleteRecord(sFinCode, True, True, Me.Name) Then
                             ClearForm()
                             .gf_IntializeForm(dgvSummary)
+                            iDeleteDirty = 0
                             mblnDirty = FMergeBusiness.clsData.Modified.gbSaved
                             tabInfomation.SelectTab("tabpSummary")
                             txtCode.Focus()

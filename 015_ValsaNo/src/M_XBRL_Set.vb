@@ -81,6 +81,7 @@ Public Class M_XBRL_Set
                         Call .gf_IntializeForm(dgvSummary, cboCurrency, cboMethodBS, cboMethodPL)
                         Call .gf_ClearForm(Me)
                         sFinCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = Modified.No
                         tabInfomation.SelectTab("tabpSummary")
                     End If

@@ -79,6 +79,7 @@ Public Class M_XBRL_ShareItem
                 .gf_IntializeForm(dgvSummary, cboXBRLSet)
                 gs_ClearForm()
                 sFinCode = ""
+                iDeleteDirty = 0
                 mblnDirty = Modified.No
                 tabInfomation.SelectTab("tabpSummary")
             End If

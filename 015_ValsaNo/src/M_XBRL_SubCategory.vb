@@ -120,6 +120,7 @@ Public Class M_XBRL_SubCategory
                         gs_ClearForm()
 
                         sFinCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = Modified.No
 
                         tabInfomation.SelectTab("tabpSummary")

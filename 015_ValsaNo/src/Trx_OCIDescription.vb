@@ -57,6 +57,7 @@ Public Class Trx_OCIDescription
                         .gf_IntializeForm(dgvSummary, cboSubCategory)
                         .gf_ClearForm(Me)
                         sFinOtherDescriptionCode = ""
+                        DeleteDirty = 0
                         mblnDirty = clsData.Modified.No
                         tabInfomation.SelectTab("tabpSummary")
                     End If

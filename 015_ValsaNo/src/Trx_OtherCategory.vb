@@ -106,6 +106,7 @@ Public Class Trx_OtherCategory
                         .gf_IntializeForm(Me.dgvSummary, Me.cboType)
                         .gf_ClearForm(Me)
                         sFinOtherCategoryCode = ""
+                        DeleteDirty = 0
                         mblnDirty = clsData.Modified.No 'Reset Form Dirty Flag after deletion
                         tabInfomation.SelectTab("tabpSummary")
 

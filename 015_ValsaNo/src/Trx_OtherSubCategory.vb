@@ -140,6 +140,7 @@ Public Class Trx_OtherSubCategory
                 Call pclsOtherSubCategory.gf_IntializeForm(Me.dgvSummary, Me.dgvSubCategory, cboMainCategory)
                 Call pclsOtherSubCategory.gf_ClearForm(Me)
                 Me.sFinOtherSubCategoryCode = ""
+                Me.DeleteDirty = 0
                 Me.mblnDirty = clsData.Modified.match
                 Me.tabInfomation.SelectTab("tabpSummary")
             End If

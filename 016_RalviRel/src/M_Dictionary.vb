@@ -311,6 +311,7 @@ Public Class M_Dictionary
                     ' clear everything
                     clearForm()
                     sFinDictionaryCode = ""
+                    DeleteDirty = 0
 
                     ' exit form
                     mblnDirty = Modified.No
