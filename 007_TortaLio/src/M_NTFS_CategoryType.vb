@@ -192,11 +192,12 @@ Public Class M_NTFS_CategoryType
                 ' Reset after loading, since any text change sets the flag through
                 ' DataTextChanged.
                 mblnDirty = 0
-                ' The row index moves only after a successful load; an exception is swallowed and
+                ' The row index moves only after a successful load; an exception is reported and
                 ' leaves the position unchanged.
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -216,6 +217,7 @@ Public Class M_NTFS_CategoryType
                 iCurRow += 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

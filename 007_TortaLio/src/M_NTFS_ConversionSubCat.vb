@@ -614,8 +614,9 @@ Public Class M_NTFS_ConversionSubCat
                 Me.iCurRow = Me.iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             '-------------------------------------------------------------------------------
-            '   Any error during navigation is ignored.
+            '   Any error during navigation is reported.
             '-------------------------------------------------------------------------------
         End Try
     End Sub
@@ -639,11 +640,11 @@ Public Class M_NTFS_ConversionSubCat
                 Me.RetrieveFormData()
                 Me.mblnDirty = clsData.Modified.No
                 ' As in NavigateUp, the index moves only after a successful retrieve. Exceptions
-                ' are swallowed, so a failed read just leaves the form as it was.
+                ' are reported, so a failed read just leaves the form as it was.
                 Me.iCurRow = Me.iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -235,6 +235,7 @@ Public Class M_NTFS_MainCategory
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -250,6 +251,7 @@ Public Class M_NTFS_MainCategory
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -216,11 +216,12 @@ Partial Public Class M_NTFS_TemplatePlan
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_Notes_TemplatePlan_Code").Value
                 RetrieveFormData()
                 ' Clear the dirty flag and move iCurRow only after the retrieve succeeds. An
-                ' exception is swallowed, so the position stays on the old row.
+                ' exception is reported, so the position stays on the old row.
                 mblnDirty = Modified.clear
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -234,6 +235,7 @@ Partial Public Class M_NTFS_TemplatePlan
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -622,7 +622,7 @@ Public Class Trx_NTFSV2_Journal_Entry
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -643,7 +643,7 @@ Public Class Trx_NTFSV2_Journal_Entry
 
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region

@@ -404,7 +404,7 @@ Public Class Trx_NTFSV2_SubGrp_Comment
                 iCurRow -= 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -420,7 +420,7 @@ Public Class Trx_NTFSV2_SubGrp_Comment
                 iCurRow += 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

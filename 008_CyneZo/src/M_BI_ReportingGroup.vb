@@ -280,6 +280,7 @@ Public Class M_BI_ReportingGroup
             mblnDirty = clsData.Modified.NoAction
             iCurRow = iCurRow - 1
         Catch Ex As Exception
+            gclsError.gf_ErrorHandler(Ex)
         End Try
     End Sub
 
@@ -292,6 +293,7 @@ Public Class M_BI_ReportingGroup
             mblnDirty = clsData.Modified.NoAction
             iCurRow = iCurRow + 1
         Catch Ex As Exception
+            gclsError.gf_ErrorHandler(Ex)
         End Try
 
     End Sub

@@ -191,12 +191,12 @@ Public Class M_AdditionalSegmentDescription
                 RetrieveFormData(sFinSegmentInfoTranDescCode)
                 ' Loading the row raises TextChanged, so the dirty flag is cleared after it.
                 mblnDirty = False
-                ' Any exception is swallowed, so iCurRow keeps its old value if reading the row or
+                ' Any exception is reported, so iCurRow keeps its old value if reading the row or
                 ' loading it fails.
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -210,7 +210,7 @@ Public Class M_AdditionalSegmentDescription
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

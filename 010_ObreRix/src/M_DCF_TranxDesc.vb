@@ -191,10 +191,11 @@ Public Class M_DCF_TranxDesc
                 RetrieveFormData()
                 mblnDirty = clsData.Modified.No
                 ' iCurRow moves only after the lookup succeeds. An exception from the grid is
-                ' swallowed and leaves the position unchanged.
+                ' reported and leaves the position unchanged.
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -208,6 +209,7 @@ Public Class M_DCF_TranxDesc
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

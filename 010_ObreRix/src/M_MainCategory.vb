@@ -149,12 +149,13 @@ Public Class M_MainCategory
                 ' Setting the text boxes raises DataTextChanged, which marks the form modified, so
                 ' the flag is reset after loading.
                 mblnDirty = FMergeBusiness.clsData.Modified.NotModify
-                ' iCurRow moves only after the load succeeds. Any exception is swallowed and
+                ' iCurRow moves only after the load succeeds. Any exception is reported and
                 ' leaves the position unchanged, but sFinMainCategoryCode may already hold the new
                 ' code.
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -168,6 +169,7 @@ Public Class M_MainCategory
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

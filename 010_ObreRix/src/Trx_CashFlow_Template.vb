@@ -719,6 +719,7 @@ Public Class Trx_CashFlow_Template
                 Me.tabCashFlow.SelectTab("tabpCashFlowMovement")
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -733,7 +734,7 @@ Public Class Trx_CashFlow_Template
                 Me.tabCashFlow.SelectTab("tabpCashFlowMovement")
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -213,6 +213,7 @@ Public Class M_BudgetPlanSetup
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -226,7 +227,7 @@ Public Class M_BudgetPlanSetup
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
    

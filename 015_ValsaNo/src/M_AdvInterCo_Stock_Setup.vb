@@ -406,7 +406,7 @@ Public Class M_AdvInterCo_Stock_Setup
         'To Navigate to Previous
         Try
             ' The bounds check keeps iCurRow within 0 to Rows.Count - 1. iCurRow changes only
-            ' after the retrieve succeeds, and errors are swallowed, so a failed move leaves the
+            ' after the retrieve succeeds, and errors are reported, so a failed move leaves the
             ' position unchanged.
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_Adv_StockCode").Value     'set AutoGenerate Code with Selected ID
@@ -417,6 +417,7 @@ Public Class M_AdvInterCo_Stock_Setup
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -433,6 +434,7 @@ Public Class M_AdvInterCo_Stock_Setup
                 iCurRow += 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     '*01  - ADD END --------------------

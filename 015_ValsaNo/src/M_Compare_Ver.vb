@@ -316,7 +316,7 @@ Public Class M_Compare_Ver
     ''' </summary>
     ''' <remarks>N/A</remarks>
     Private Sub NavigateUp()
-        ' Any exception is swallowed; iCurRow moves only after the record has been displayed.
+        ' Any exception is reported; iCurRow moves only after the record has been displayed.
         Try
             ' The first row has index 0, so Up does nothing there.
             If iCurRow > 0 Then
@@ -329,6 +329,7 @@ Public Class M_Compare_Ver
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             'Do nothing
         End Try
     End Sub
@@ -350,6 +351,7 @@ Public Class M_Compare_Ver
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             'Do nothing
         End Try
     End Sub

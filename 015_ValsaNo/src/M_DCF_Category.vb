@@ -517,7 +517,7 @@ Public Class M_DCF_Category
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -529,7 +529,7 @@ Public Class M_DCF_Category
     Private Sub NavigateDown()
         Try
             ' Down stops at the last summary row. With 5 rows and iCurRow = 4, 4 < 4 is false and
-            ' nothing loads. Any error is swallowed, leaving iCurRow unchanged.
+            ' nothing loads. Any error is reported, leaving iCurRow unchanged.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinCode = dgvSummary.dgvData.Rows((iCurRow + 1)).Cells("Fin_DCF_Category_Code").Value
 
@@ -541,7 +541,7 @@ Public Class M_DCF_Category
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     '******************************************************************************

@@ -281,6 +281,7 @@ Public Class M_DataExtractExport_TemptPack_Other
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -300,6 +301,7 @@ Public Class M_DataExtractExport_TemptPack_Other
                 iCurRow += 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -256,7 +256,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -271,6 +271,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

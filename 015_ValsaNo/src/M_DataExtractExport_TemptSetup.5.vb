@@ -56,11 +56,11 @@ Partial Public Class M_DataExtractExport_TemptSetup
                 ' form dirty, so the flag must be reset after the load and not before it.
                 mblnDirty = clsData.Modified.eNo
                 ' The row index moves only after the record loads. If loading throws, the
-                ' exception is swallowed and the form stays on the current row.
+                ' exception is reported and the form stays on the current row.
                 Me.iCurRow -= 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -75,7 +75,7 @@ Partial Public Class M_DataExtractExport_TemptSetup
                 Me.iCurRow += 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -108,7 +108,7 @@ Partial Public Class M_InterCoDiv_Main
     Private Sub NavigateUp()
         Try
             ' Nothing happens on the first row. The position changes only after the load succeeds,
-            ' and errors are swallowed, so a failed load leaves iCurRow where it was.
+            ' and errors are reported, so a failed load leaves iCurRow where it was.
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows.Item(iCurRow - 1).Cells(0).Value
                 RetrieveFormData()
@@ -117,6 +117,7 @@ Partial Public Class M_InterCoDiv_Main
                 iCurRow = iCurRow - 1
             End If
         Catch Ex As Exception
+            gclsError.gf_ErrorHandler(Ex)
         End Try
     End Sub
 
@@ -133,6 +134,7 @@ Partial Public Class M_InterCoDiv_Main
                 iCurRow = iCurRow + 1
             End If
         Catch Ex As Exception
+            gclsError.gf_ErrorHandler(Ex)
         End Try
     End Sub
 

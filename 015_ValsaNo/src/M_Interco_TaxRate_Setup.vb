@@ -364,7 +364,7 @@ Public Class M_Interco_TaxRate_Setup
 
     Private Sub NavigateUp()
         Try
-            ' iCurRow changes only after the retrieval succeeds. An exception is swallowed and
+            ' iCurRow changes only after the retrieval succeeds. An exception is reported and
             ' leaves the position where it was.
             If iCurRow > 0 Then
                 sFinCode = CStr(dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_TaxRateCode").Value)
@@ -373,6 +373,7 @@ Public Class M_Interco_TaxRate_Setup
                 iCurRow -= 1
             End If
         Catch rowex As Exception
+            gclsError.gf_ErrorHandler(rowex)
         End Try
     End Sub
 
@@ -386,6 +387,7 @@ Public Class M_Interco_TaxRate_Setup
                 iCurRow += 1
             End If
         Catch rowex As Exception
+            gclsError.gf_ErrorHandler(rowex)
         End Try
     End Sub
 

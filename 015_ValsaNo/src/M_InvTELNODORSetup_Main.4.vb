@@ -55,10 +55,11 @@ Partial Public Class M_InvTELNODORSetup_Main
                 ' whenever a saved record is on screen and 0 after the form is cleared.
                 blnLoadForm = True : RetrieveFormData() : blnLoadForm = False : iDeleteDirty = 1 : mblnDirty = Modified.Unmodified
                 ' The row index moves last, so an exception above leaves it on the previous row.
-                ' The exception is swallowed.
+                ' The exception is reported.
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -72,6 +73,7 @@ Partial Public Class M_InvTELNODORSetup_Main
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

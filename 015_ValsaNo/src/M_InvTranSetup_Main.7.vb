@@ -119,6 +119,7 @@ Partial Public Class M_InvTranSetup_Main
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -137,6 +138,7 @@ Partial Public Class M_InvTranSetup_Main
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -221,6 +221,7 @@ Public Class M_InvTran_AgrCode_Setup
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -235,6 +236,7 @@ Public Class M_InvTran_AgrCode_Setup
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

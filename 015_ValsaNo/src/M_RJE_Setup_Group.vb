@@ -187,7 +187,7 @@ Public Class M_RJE_Setup_Group
 
     Private Sub NavigateUp()
         Try
-            ' On the first row nothing happens; errors are swallowed and iCurRow stays unchanged.
+            ' On the first row nothing happens; errors are reported and iCurRow stays unchanged.
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_RJe_Setup_Group_Code").Value
                 RetrieveFormData()
@@ -195,6 +195,7 @@ Public Class M_RJE_Setup_Group
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -208,6 +209,7 @@ Public Class M_RJE_Setup_Group
                 iCurRow += 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

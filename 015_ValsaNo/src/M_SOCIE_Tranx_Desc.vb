@@ -312,7 +312,7 @@ Public Class M_SOCIE_Tranx_Desc
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-            'no catch
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -326,7 +326,7 @@ Public Class M_SOCIE_Tranx_Desc
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-            'no catch
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

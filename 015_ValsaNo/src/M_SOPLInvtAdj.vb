@@ -197,7 +197,7 @@ Public Class M_SOPLInvtAdj
             ' current row.
             iCurRow = iCurRow - 1
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -212,7 +212,7 @@ Public Class M_SOPLInvtAdj
             mblnDirty = Modified.No
             iCurRow = iCurRow + 1
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

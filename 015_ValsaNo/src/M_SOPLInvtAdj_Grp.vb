@@ -253,6 +253,7 @@ Public Class M_SOPLInvtAdj_Grp
                 Me.iCurRow = Me.iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -268,6 +269,7 @@ Public Class M_SOPLInvtAdj_Grp
                 Me.iCurRow = Me.iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -444,11 +444,12 @@ Public Class M_SmallBal_ExclList
                 mblnDirty = clsData.Modified.No
 
                 ' Moved only after the load, so a failed load still updates the row. Any exception
-                ' is swallowed before this line, leaving the row unchanged.
+                ' is reported before this line, leaving the row unchanged.
                 iCurRow = iCurRow - 1
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -470,6 +471,7 @@ Public Class M_SmallBal_ExclList
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

@@ -104,7 +104,7 @@ Partial Public Class M_XBRL_Linkage_Notes
     Private Sub NavigateUp()
         Try
             ' iCurRow indexes dgvSummary rows, so moving up needs a row above. Any exception is
-            ' swallowed, and iCurRow changes only after the load finishes, so a failed load keeps
+            ' reported, and iCurRow changes only after the load finishes, so a failed load keeps
             ' the old position.
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_XBRL_LinkageCode").Value
@@ -120,6 +120,7 @@ Partial Public Class M_XBRL_Linkage_Notes
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -136,6 +137,7 @@ Partial Public Class M_XBRL_Linkage_Notes
                 iCurRow += 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

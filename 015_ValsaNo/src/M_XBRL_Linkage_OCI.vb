@@ -656,7 +656,7 @@ Public Class M_XBRL_Linkage_OCI
                     iCurRow = iCurRow - 1
                 End If
             Catch ex As Exception
-
+                gclsError.gf_ErrorHandler(ex)
             End Try
 
         End Sub
@@ -675,7 +675,7 @@ Public Class M_XBRL_Linkage_OCI
                     iCurRow = iCurRow + 1
                 End If
             Catch ex As Exception
-
+                gclsError.gf_ErrorHandler(ex)
             End Try
 
         End Sub

@@ -278,7 +278,7 @@ Public Class M_XBRL_Section
 #Region "Form Module Procedures"
     Private Sub NavigateUp()
         Try
-            ' At the first row nothing happens. Any error while loading the row is swallowed, and
+            ' At the first row nothing happens. Any error while loading the row is reported, and
             ' iCurRow is then left unchanged.
             If iCurRow > 0 Then
                 sFinCode = CType(dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_XBRL_Section_Code").Value, String)
@@ -288,6 +288,7 @@ Public Class M_XBRL_Section
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -301,6 +302,7 @@ Public Class M_XBRL_Section
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

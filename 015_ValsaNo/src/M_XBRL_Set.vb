@@ -181,6 +181,7 @@ Public Class M_XBRL_Set
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -195,6 +196,7 @@ Public Class M_XBRL_Set
 
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -184,11 +184,11 @@ Public Class M_XBRL_ShareItem
                 ' DataTextChanged.
                 mblnDirty = Modified.No
                 ' The index moves only after a successful load. If anything throws, it is
-                ' swallowed and the position stays unchanged.
+                ' reported and the position stays unchanged.
                 iCurRow -= 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -203,7 +203,7 @@ Public Class M_XBRL_ShareItem
                 iCurRow += 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -235,6 +235,7 @@ Public Class M_XBRL_SubCategory
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -249,6 +250,7 @@ Public Class M_XBRL_SubCategory
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -159,6 +159,7 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -172,6 +173,7 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

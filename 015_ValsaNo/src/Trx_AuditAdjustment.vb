@@ -542,6 +542,7 @@ Partial Public Class Trx_AuditAdjustment
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -557,7 +558,7 @@ Partial Public Class Trx_AuditAdjustment
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

@@ -447,7 +447,7 @@ Public Class Trx_AuditAdjustment_Template
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -462,7 +462,7 @@ Public Class Trx_AuditAdjustment_Template
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -506,7 +506,7 @@ Public Class Trx_CF_SubGroupAcqDisp
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -523,7 +523,7 @@ Public Class Trx_CF_SubGroupAcqDisp
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

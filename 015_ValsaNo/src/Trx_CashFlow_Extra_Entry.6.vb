@@ -68,6 +68,7 @@ Partial Public Class Trx_CashFlow_Extra_Entry
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -90,6 +91,7 @@ Partial Public Class Trx_CashFlow_Extra_Entry
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

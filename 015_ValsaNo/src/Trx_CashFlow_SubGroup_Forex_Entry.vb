@@ -696,6 +696,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -713,6 +714,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -217,7 +217,7 @@ Partial Public Class Trx_Edit_COAMapping
 
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -240,7 +240,7 @@ Partial Public Class Trx_Edit_COAMapping
 
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

@@ -311,6 +311,7 @@ Public Class Trx_EffectiveCOA
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -328,6 +329,7 @@ Public Class Trx_EffectiveCOA
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -583,7 +583,7 @@ Public Class Trx_Interco_Offset_Entry
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -600,7 +600,7 @@ Public Class Trx_Interco_Offset_Entry
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

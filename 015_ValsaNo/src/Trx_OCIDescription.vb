@@ -186,7 +186,7 @@ Public Class Trx_OCIDescription
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -199,6 +199,7 @@ Public Class Trx_OCIDescription
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region

@@ -240,6 +240,7 @@ Public Class Trx_OtherCategory
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             'Since the field does not bound to database but it will still be updated even it is emty, hence this error will not get out
         End Try
     End Sub
@@ -249,7 +250,7 @@ Public Class Trx_OtherCategory
         'Purpose: Allow User to navigate DOWN in Form but within the filter view
         '---------------------------
         Try
-            ' Does nothing on the last row; a failed load is swallowed and iCurRow stays put, as
+            ' Does nothing on the last row; a failed load is reported and iCurRow stays put, as
             ' in NavigateUp.
             If iCurRow < Me.dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinOtherCategoryCode = Me.dgvSummary.dgvData.Rows.Item(iCurRow + 1).Cells(0).Value   'Read the new category code from the record
@@ -259,6 +260,7 @@ Public Class Trx_OtherCategory
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             'Since the field does not bound to database but it will still be updated even it is emty, hence this error will not get out
         End Try
     End Sub

@@ -530,6 +530,7 @@ Public Class Trx_OtherComprehensiveIcomeTemplate
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -545,6 +546,7 @@ Public Class Trx_OtherComprehensiveIcomeTemplate
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

@@ -242,7 +242,7 @@ Public Class Trx_OtherSubCategory
 
     Private Sub NavigateUp()
         Try
-            ' On the first row nothing happens. Any error is swallowed, and iCurRow then keeps its
+            ' On the first row nothing happens. Any error is reported, and iCurRow then keeps its
             ' old value.
             If iCurRow > 0 Then
                 Me.sFinOtherSubCategoryCode = Me.dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
@@ -252,7 +252,7 @@ Public Class Trx_OtherSubCategory
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -267,7 +267,7 @@ Public Class Trx_OtherSubCategory
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region

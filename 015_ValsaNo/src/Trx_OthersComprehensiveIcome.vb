@@ -733,7 +733,7 @@ Public Class Trx_OthersComprehensiveIcome
 
     Private Sub NavigateUp()
         Try
-            ' iCurRow changes only after the record is retrieved. An exception is swallowed and
+            ' iCurRow changes only after the record is retrieved. An exception is reported and
             ' leaves the position where it was.
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
@@ -743,6 +743,7 @@ Public Class Trx_OthersComprehensiveIcome
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -757,6 +758,7 @@ Public Class Trx_OthersComprehensiveIcome
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -549,6 +549,7 @@ Public Class Trx_RJE_SpecifyBal_Entry
 
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -565,6 +566,7 @@ Public Class Trx_RJE_SpecifyBal_Entry
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -27,7 +27,7 @@ Partial Public Class Trx_SOCIEEntry
         Try
             If iCurRow > 0 Then
                 ' The code is read before the reload and iCurRow moves only afterwards, so a row
-                ' that fails to read leaves the position unchanged. Any exception is swallowed.
+                ' that fails to read leaves the position unchanged. Any exception is reported.
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_SOCIE_Code").Value
                 Call RetrieveFormData()
                 ' The reload fills controls, so the dirty flag is reset afterwards; moving to a
@@ -36,6 +36,7 @@ Partial Public Class Trx_SOCIEEntry
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     '=============================================================================
@@ -51,6 +52,7 @@ Partial Public Class Trx_SOCIEEntry
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region

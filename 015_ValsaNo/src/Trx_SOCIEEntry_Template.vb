@@ -922,7 +922,7 @@ Public Class Trx_SOCIEEntry_Template
                 tabSOCIE.SelectTab("tabpOCITranx")
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -938,7 +938,7 @@ Public Class Trx_SOCIEEntry_Template
                 tabSOCIE.SelectTab("tabpOCITranx")
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

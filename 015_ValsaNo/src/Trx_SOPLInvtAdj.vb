@@ -549,6 +549,7 @@ Public Class Trx_SOPLInvtAdj
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -572,6 +573,7 @@ Public Class Trx_SOPLInvtAdj
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

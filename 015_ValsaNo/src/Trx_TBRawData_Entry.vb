@@ -681,6 +681,7 @@ Public Class Trx_TBRawData_Entry
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -707,6 +708,7 @@ Public Class Trx_TBRawData_Entry
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     ''' <summary>

@@ -689,6 +689,7 @@ Public Class Trx_TBRawData_OBTBEntry
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -712,6 +713,7 @@ Public Class Trx_TBRawData_OBTBEntry
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
