@@ -86,6 +86,8 @@ Public Class M_SeverReg
             Me.Close()
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
+        Finally
+            fsInfo.Close()
         End Try
 
     End Sub
