@@ -73,6 +73,7 @@ Public Class M_CurrencyMonthly_Budget
     End Sub
 
     Private Sub chkAll_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkAll.CheckedChanged
+        blnIntialize = True
         If chkAll.Checked = True Then
             pclsCurrencyMonthly.gf_IntializeForm(dgvCurrency, cboPeriod, "all", "")
         Else
@@ -84,6 +85,7 @@ Public Class M_CurrencyMonthly_Budget
         Else
             chkAll.Text = "Show All"
         End If
+        blnIntialize = False
     End Sub
 
 #Region "tlb Form Button Code"
