@@ -171,12 +171,14 @@ Public Class M_Industries
         ' prompt when focus leaves the details tab during closing.
         ClickTime = 1
         'Closes form
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim iResult As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If iResult = Windows.Forms.DialogResult.Yes Then
             'Saves data input
             Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf iResult = Windows.Forms.DialogResult.No Then
+            ' Cleared only when the changes are discarded; Cancel or a failed save keeps them.
+            mblnDirty = 0
         End If
-        ' Cleared whatever the user answered, so nothing prompts again while the form closes.
-        mblnDirty = 0
         ' Lets tabpDetails_Leave prompt again.
         ClickTime = 0
     End Sub

@@ -134,12 +134,13 @@ Public Class M_JournalMaster
         ' Flag tells tabpDetails_Leave to skip its own prompt while the close prompt is handled
         ' here.
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim iResult As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If iResult = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf iResult = DialogResult.No Then
+            ' Cleared only when the changes are discarded; Cancel or a failed save keeps them.
+            mblnDirty = clsData.Modified.No
         End If
-        ' Cleared whatever the user answered, so the same changes are not asked about a second
-        ' time.
-        mblnDirty = clsData.Modified.No
         ClickTime = 0
     End Sub
 

@@ -135,8 +135,9 @@ Public Class M_Region
         ' ClickTime = 1 stops tabpDetails_Leave from asking about unsaved changes a second time
         ' while closing.
         ClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = Modified.No
+        Dim iResult As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If iResult = Windows.Forms.DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
+        If iResult = Windows.Forms.DialogResult.No Then mblnDirty = Modified.No
         ClickTime = 0
     End Sub
 #End Region

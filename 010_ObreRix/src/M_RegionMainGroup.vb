@@ -185,9 +185,10 @@ Public Class M_RegionMainGroup
                 ' A Yes answer saves through Save&Close, which closes only when rights and
                 ' validation pass.
                 tlbBsForm_ToolBarbtnSaveNClose_Click()
+            Case DialogResult.No
+                '   Set mblnDirty as 0 to indicate the changes were discarded
+                mblnDirty = 0
         End Select
-        '   Set mblnDirty as 0 to indicate no action or change has taken place
-        mblnDirty = 0
         ClickTime = 0
     End Sub
 
