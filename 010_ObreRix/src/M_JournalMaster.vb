@@ -283,8 +283,8 @@ Public Class M_JournalMaster
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsJournalMaster.gf_ClearForm(Me)
+                mblnDirty = clsData.Modified.No
             End If
-            mblnDirty = clsData.Modified.Yes
         End If
     End Sub
 
