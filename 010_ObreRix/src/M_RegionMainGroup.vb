@@ -425,7 +425,10 @@ Public Class M_RegionMainGroup
             ' ones.
             dgvSelectRegion.Sort(dgvSelectRegion.Columns("Select"), System.ComponentModel.ListSortDirection.Ascending)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            ClearForm()
+            sFinCode = ""
+            DeleteDirty = 0
         End Try
     End Sub
 
