@@ -296,8 +296,10 @@ Public Class clsConnection
 
                     If bOLD Then
                         Dim o_FileStream As New System.IO.FileStream(strFileName, IO.FileMode.Open)
-                        dtsTmp.ReadXml(o_FileStream)
-                        o_FileStream.Close()
+                        Using o_FileStream
+                            dtsTmp.ReadXml(o_FileStream)
+                            o_FileStream.Close()
+                        End Using
                         dtbTmp = dtsTmp.Tables(dtsTmp.Tables.IndexOf("FMerge_Instance"))
                         With dtbTmp
                             If .Rows.Count = 0 Then
@@ -359,8 +361,10 @@ Public Class clsConnection
                         ' read, which is the file's first entry either way.
                         If bOLD Then
                             Dim o_FileStream As New System.IO.FileStream(strFileName, IO.FileMode.Open)
-                            dtsTmp.ReadXml(o_FileStream)
-                            o_FileStream.Close()
+                            Using o_FileStream
+                                dtsTmp.ReadXml(o_FileStream)
+                                o_FileStream.Close()
+                            End Using
                             dtbTmp = dtsTmp.Tables(dtsTmp.Tables.IndexOf("FMerge_Instance"))
                             With dtbTmp
                                 If .Rows.Count = 0 Then
@@ -414,8 +418,10 @@ Public Class clsConnection
                     End If
                     If bOLD Then
                         Dim o_FileStream As New System.IO.FileStream(strFileName, IO.FileMode.Open)
-                        dtsTmp.ReadXml(o_FileStream)
-                        o_FileStream.Close()
+                        Using o_FileStream
+                            dtsTmp.ReadXml(o_FileStream)
+                            o_FileStream.Close()
+                        End Using
                         dtbTmp = dtsTmp.Tables(dtsTmp.Tables.IndexOf("FMerge_Instance"))
                         With dtbTmp
                             If .Rows.Count = 0 Then
