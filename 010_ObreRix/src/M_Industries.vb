@@ -59,6 +59,7 @@ Public Class M_Industries
 
         'Clears field key
         sFinCode = ""
+        DeleteDirty = 0
 
         ' The form is cleared before the modified flag is reset below, so the reset takes effect
         ' last.
@@ -92,6 +93,7 @@ Public Class M_Industries
                         .gf_ClearForm(Me)
                         'Sets primary code to nothing
                         sFinCode = ""
+                        DeleteDirty = 0
                     Else
                         pclsError.gf_ErrorHandler("IndustryInUsed", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         ' Leaves the record and the modified flag in place and stays on the
@@ -149,6 +151,7 @@ Public Class M_Industries
 
                     'Sets primary code to nothing
                     sFinCode = ""
+                    DeleteDirty = 0
 
                     'Sets focus to the input field
                     txtIndustryCode.Focus()

@@ -13,8 +13,8 @@ Public Class M_IndustryGroup
     ''' </summary>
     Dim mblnDirty As clsData.Modified
     ''' <summary>
-    ''' Only a record opened from the summary grid sets this to 1, and returning to the first tab
-    ''' resets it to 0. Its value is passed to the delete confirmation.
+    ''' Only a record opened from the summary grid sets this to 1; returning to the first tab, Add,
+    ''' a delete and Save and New reset it to 0. Its value is passed to the delete confirmation.
     ''' </summary>
     Dim DeleteDirty As Integer
     ''' <summary>
@@ -47,6 +47,7 @@ Public Class M_IndustryGroup
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        DeleteDirty = 0
         ClearForm()
         tabInfomation.SelectTab("tabpDetails")
         txtIndustryGroupCode.Focus()
@@ -63,6 +64,7 @@ Public Class M_IndustryGroup
                         .gf_IntializeForm(dgvSummary, dgvSelectIndustry, txtIndustryGroupCode)
                         ClearForm()
                         sFinCode = ""
+                        DeleteDirty = 0
                     Else
                         gclsError.gf_ErrorHandler("IndustrySubGroupInUsed", vbOKOnly, vbCritical, False)
                         Exit Sub
@@ -95,6 +97,7 @@ Public Class M_IndustryGroup
                     .gf_IntializeForm(dgvSummary, dgvSelectIndustry, txtIndustryGroupCode)
                     ClearForm()
                     sFinCode = ""
+                    DeleteDirty = 0
                     txtIndustryGroupCode.Focus()
                     mblnDirty = 0
                 End If

@@ -54,6 +54,7 @@ Public Class M_JournalMaster
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        DeleteDirty = 0
         pclsJournalMaster.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         cboJournalType.Focus()
@@ -123,6 +124,7 @@ Public Class M_JournalMaster
                     .gf_IntializeForm(Me.dgvSummary, Me.cboJournalType, Me.txtPrefix, Me.txtRunningNo)
                     .gf_ClearForm(Me)
                     sFinCode = ""
+                    DeleteDirty = 0
                     cboJournalType.Focus()
                     mblnDirty = clsData.Modified.No
                 End If

@@ -51,6 +51,7 @@ Public Class M_Region
 
         ' An empty code makes the next save a new record rather than an update.
         sFinCode = "" '--- A0132 ----
+        DeleteDirty = 0
         tabInfomation.SelectTab("tabpDetails") ' - 1
         txtRegionCode.Focus()                  ' - 2
 
@@ -80,6 +81,7 @@ Public Class M_Region
                         .gf_IntializeForm(Me.dgvSummary, Me.dgvSelectIndustry, Me.txtRegionCode, Me.chkShowAll, IIf(rbtnCustLocation.Checked = True, "CL", "CA"), IIf(rbtnSCustLoc.Checked = True, "CL", "CA"))
                         ClearForm()
                         sFinCode = ""
+                        DeleteDirty = 0
                     Else
                         gclsError.gf_ErrorHandler("RegionInUsed", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                         Exit Sub
@@ -122,6 +124,7 @@ Public Class M_Region
                     ' This resets to new-record mode, so the next save inserts rather than
                     ' overwriting the region just saved.
                     sFinCode = ""
+                    DeleteDirty = 0
                     txtRegionCode.Focus()
                     mblnDirty = Modified.No
                 End If
@@ -242,7 +245,7 @@ Public Class M_Region
             RetrieveFormData(sFinCode)
             txtRegionCode.Focus()
             ' DeleteDirty is passed to gf_DeleteInfo. It is 1 after a record is opened and 0 after
-            ' returning to the summary tab.
+            ' returning to the summary tab, Add, a delete or Save and New.
             DeleteDirty = 1
             mblnDirty = Modified.No
         End If

@@ -17,7 +17,7 @@ Public Class M_RegionMainGroup
     Private mblnDirty As Modified
     ''' <summary>
     ''' Set to 1 once a record is opened from the summary and back to 0 on return to the summary
-    ''' tab. It is passed to gf_DeleteInfo.
+    ''' tab, Add, a delete or Save and New. It is passed to gf_DeleteInfo.
     ''' </summary>
     Private DeleteDirty As Integer
     Private iCurRow As Integer
@@ -56,6 +56,7 @@ Public Class M_RegionMainGroup
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         '   Track the current row for future reference
         sFinCode = ""
+        DeleteDirty = 0
         '   Application focus shift to detail tab
         tabInfomation.SelectTab("tabpDetails")
         '   Shift cursor to 1st control
@@ -120,6 +121,7 @@ Public Class M_RegionMainGroup
                         Call ClearForm()
                         '   Reset sFinCode to null
                         sFinCode = ""
+                        DeleteDirty = 0
                         '   Set mblnDirty as 0 to indicate no action or change has taken place
                         mblnDirty = 0
                         '   Application focus shift to summary tab
@@ -167,6 +169,7 @@ Public Class M_RegionMainGroup
                     Call ClearForm()
                     '   Initialize primary field
                     sFinCode = ""
+                    DeleteDirty = 0
                     '   Application focus shift to first textbox
                     txtRegionCode.Focus()
                     '   Set mblnDirty as 0 to indicate no action or change has taken place
