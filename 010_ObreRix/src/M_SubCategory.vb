@@ -157,12 +157,13 @@ Public Class M_SubCategory
         ' While ClickTime is 1, tabpDetails_Leave returns at once, so closing does not prompt a
         ' second time.
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgResult As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgResult = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgResult = Windows.Forms.DialogResult.No Then
+            ' Only No drops the edits; Cancel or a failed save keeps the next prompt.
+            mblnDirty = clsData.Modified.Clean
         End If
-        ' The form is marked clean whatever the user answered, so nothing prompts again after
-        ' closing.
-        mblnDirty = clsData.Modified.Clean
         ClickTime = 0
     End Sub
 
