@@ -295,12 +295,11 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
                 Else
                     .gf_ClearForm(Me)
                     .gf_IntializeForm(dgvSummary, cboEntity, cboInvCo, cboEntityBetween)
-                    mblnDirty = CType(0, clsData.Modified)
                     ClearForm()
+                    mblnDirty = CType(0, clsData.Modified)
                     DeleteDirty = 0
                 End If
             End With
-            mblnDirty = CType(1, clsData.Modified)
         End If
     End Sub
 
