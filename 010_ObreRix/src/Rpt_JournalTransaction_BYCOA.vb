@@ -129,7 +129,7 @@ Public Class Rpt_JournalTransaction_BYCOA
         Try
             pclsRptJournalTransaction_BYCOA.gf_InitializePeriodLookUp(cboYearLookUp, cboPeriodLookUp, bIsFrom, bIsFromLoad, pclsRptJournalTransaction_BYCOA.pgTransactionYearType, pclsRptJournalTransaction_BYCOA.sFirstYearCode)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

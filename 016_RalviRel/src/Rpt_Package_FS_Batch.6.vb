@@ -454,6 +454,7 @@ Partial Public Class Rpt_Package_FS_Batch
         Try
             pclsRptJournalTransaction_BYCOA.gf_InitializePeriodLookUp(cboYearLookUp, cboPeriodLookUp, bIsFrom, bIsFromLoad, pclsRptPackageFSBatch.pgTransactionYearType, pclsRptPackageFSBatch.sFirstYearCode)
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
