@@ -271,6 +271,7 @@ Public Class T_ClearImportSetting
                     Application.DoEvents()
                 End If
             End If
+            frm_M_PasswordVerification.Dispose()
         End If
     End Sub
 End Class
