@@ -72,8 +72,10 @@ Public Class Rpt_Reports_BS
             'para process: end
             System.Windows.Forms.Application.DoEvents()
         Catch ex As Exception
-            ' The cursor is restored on failure too; the exception itself is discarded.
+            ' The cursor is restored and the loading circle stopped on failure too, and the error is shown.
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

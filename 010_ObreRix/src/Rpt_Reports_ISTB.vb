@@ -81,6 +81,7 @@ Public Class Rpt_Reports_ISTB
 
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             If l_LookUp IsNot Nothing Then l_LookUp.Dispose()
             MessageBox.Show(ex.Message)
         End Try
