@@ -103,14 +103,14 @@ Public Class Rpt_Reports_BS
     End Sub
 
     Private Sub Rpt_Reports_BS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' A failure during setup is swallowed, so the form can open with lookups left unfilled.
+        ' A failure during setup is shown.
         Try
             pclsBalanceSheet.gf_IntializeForm(cboFromPeriod, cboGroup, cboEntity, chkRemoveZero, chkShowDetail, cboLevel, lblFromPeriod)
             pclsBalanceSheet.gf_IntializeForm(dgReportList)
             pclsProfitLoss.gf_IntializeForm(cboDetails)
             gf_initializeCheckBox(chkSaveUponClosing)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

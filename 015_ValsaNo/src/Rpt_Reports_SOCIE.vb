@@ -76,6 +76,7 @@ Public Class Rpt_Reports_SOCIE
             End If
             clsRptFormSetting.gf_initializeCheckBox(chkSaveUponClosing)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub Rpt_Reports_SOCIE_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
