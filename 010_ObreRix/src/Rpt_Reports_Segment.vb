@@ -40,6 +40,7 @@ Public Class Rpt_Reports_Segment
             .gf_IntializeForm(dgReportList, "Segment")
             .gf_IntializeForm(cboLevel)
         End With
+        pclsLookUp.Dispose()
 
         FMergeBusiness.clsRptFormSetting.gf_initializeCheckBox(chkSaveUponClosing)
     End Sub

@@ -49,6 +49,7 @@ Public Class Rpt_Reports_Segment_FinancialStatement
             .gf_IntializeForm(cboLevel)
             .gf_IntializeForm(cboSegmentation, rdIndustries, rdLocation, rdAssets)
         End With
+        clsLookup.Dispose()
         Call gf_initializeCheckBox(Me.chkSaveUponClosing)
     End Sub
 
