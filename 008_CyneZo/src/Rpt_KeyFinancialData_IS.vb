@@ -303,8 +303,8 @@ Public Class Rpt_KeyFinancialData_IS
     End Sub
 
     ''' <summary>
-    ''' Of the three quarter types, only rdAnalysisQuarterly turns Preceding Year on. When any of
-    ''' the three loses its check, Preceding Year is turned off and locked.
+    ''' Of the three quarter types, only rdAnalysisQuarterly turns Preceding Year on; the other two
+    ''' turn it off, and when any of the three loses its check, Preceding Year is turned off and locked.
     ''' </summary>
     Private Sub rdAnalysisQuarterly_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdAnalysisQuarterly.CheckedChanged, rdMultipleQuarter.CheckedChanged, rdYearToQuarter.CheckedChanged
         Dim rdAnalysis As RadioButton = sender
@@ -313,6 +313,8 @@ Public Class Rpt_KeyFinancialData_IS
             clsExtended.gf_retrieveLookUpPeriod(cboFromPeriod, lblFromPeriod.Text)
             cboFromPeriod.Focus()
             rdCommonEvent()
+            chkCompare.Checked = False
+            chkCompare.Enabled = False
             If rdAnalysis.Name = "rdAnalysisQuarterly" Then
                 chkCompare.Checked = True
                 chkCompare.Enabled = False

@@ -164,6 +164,8 @@ Public Class Rpt_Reports_IS
             clsExtended.gf_retrieveLookUpPeriod(cboFromPeriod, lblFromPeriod.Text)
             cboFromPeriod.Focus()
             rdCommonEvent()
+            chkCompare.Checked = False
+            chkCompare.Enabled = False
             If rdAnalysis.Name = "rdAnalysisQuarterly" Then
                 chkCompare.Checked = True
                 chkCompare.Enabled = False
