@@ -14,6 +14,10 @@ Public Class Rpt_Reports_Associate_AcqDisp_TB
 
     End Sub
 
+    Private Sub Rpt_Reports_Associate_AcqDisp_TB_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_TB_Acquisition_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
 
         ' The form closes at once when the user's group may not view "AcqDispRpt".

@@ -25,6 +25,9 @@ Public Class Rpt_Reports_Associates_TB
         Catch ex As Exception
         End Try
     End Sub
+    Private Sub Rpt_Reports_Associates_TB_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
     Private Sub Rpt_Reports_Associates_TB_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             pclsTrialBalance.gf_IntializeForm(cboFromPeriod, cboToPeriod, cboEntity, Nothing, chkRemoveZero, lblFromPeriod, lblToPeriod)

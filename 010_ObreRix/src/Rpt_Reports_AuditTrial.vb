@@ -17,6 +17,10 @@ Public Class Rpt_Reports_AuditTrial
         End Try
     End Sub
 
+    Private Sub Rpt_Reports_AuditTrial_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_AuditTrial_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         pclsRptAuditTrial.gf_IntializeForm(cboUser, cboFormDesc, dtpStartDate)

@@ -102,6 +102,10 @@ Public Class Rpt_Reports_BS
 
     End Sub
 
+    Private Sub Rpt_Reports_BS_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_BS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' A failure during setup is shown.
         Try

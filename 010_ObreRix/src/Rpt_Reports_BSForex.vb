@@ -70,6 +70,9 @@ Public Class Rpt_Reports_BSForex
 
         End Try
     End Sub
+    Private Sub Rpt_Reports_BSForex_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
     Private Sub Rpt_Reports_BSForex_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             Using lkpLookup As New FMerge_LookUp

@@ -68,6 +68,10 @@ Public Class Rpt_Reports_BSYearRange
         End Try
     End Sub
 
+    Private Sub Rpt_Reports_BSYearRange_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_BSYearRange_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             pclsRptReportsBSYearRange.gf_IntializeForm(cboGroup, cboEntity, cboFromYear, cboToYear, cboLevel, lblReportingPeriod, lblReportingPeriodLatestYr)

@@ -21,6 +21,10 @@ Public Class Rpt_Reports_DisclosureItems
         End If
     End Sub
  
+    Private Sub Rpt_Reports_DisclosureItems_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+ 
     Public Overrides Sub Rpt_Reports_IS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             Call pclsProfitLoss.gf_IntializeForm(Me.cboFromPeriod, Me.cboGroup, Me.cboEntity, Me.chkRemoveZero, Me.chkShowDetail, Me.cboLevel, Me.lblFromPeriod)

@@ -24,6 +24,10 @@ Public Class Rpt_Reports_GWMontly
         End Try
     End Sub
 
+    Private Sub Rpt_Reports_GWMontly_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_GWMontly_load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.pclsGWMontly.gf_IntializeForm(Me.cboFromPeriod, Me.cboEntity, Me.lblFromPeriod, Me.cboType, Me.chkIsGroup, Me.cboGroup)
         gf_initializeCheckBox(Me.chkSaveUponClosing)

@@ -77,6 +77,10 @@ Public Class Rpt_Reports_IS
         End If
     End Sub
 
+    Private Sub Rpt_Reports_IS_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Public Overridable Sub Rpt_Reports_IS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             pclsProfitLoss.gf_IntializeForm(cboFromPeriod, cboGroup, cboEntity, chkRemoveZero, chkShowDetail, cboLevel, lblFromPeriod)

@@ -108,6 +108,10 @@ Public Class Rpt_Reports_ISTB
 
     End Sub
 
+    Private Sub Rpt_Reports_ISTB_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_ISTB_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Dim l_LookUp As New DrateTix.FMerge_LookUp

@@ -94,6 +94,10 @@ Public Class Rpt_Reports_ISYearRange
         End Try
     End Sub
 
+    Private Sub Rpt_Reports_ISYearRange_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Public Overridable Sub Rpt_Reports_ISYearRange_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             With pclsRptReportsISYearRange

@@ -23,6 +23,9 @@ Public Class Rpt_Reports_OBTB
         End Try
 
     End Sub
+    Private Sub Rpt_Reports_OBTB_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
     Private Sub Rpt_Reports_OBTB_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pclsOBTrialBalance.gf_IntializeForm(cboEntity)
         pclsProfitLoss.gf_IntializeForm(cboLevel)

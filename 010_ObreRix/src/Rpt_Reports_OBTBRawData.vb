@@ -18,6 +18,9 @@ Public Class Rpt_Reports_OBTBRawData
 
         End Try
     End Sub
+    Private Sub Rpt_Reports_OBTBRawData_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
 #Region "Form Event"
     Private Sub Rpt_Reports_OBTBRawData_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Call pclsRptTBRawData.gf_IntializeForm(Nothing, Nothing, Me.cboEntity, Nothing, Nothing, Me.cboLevel)

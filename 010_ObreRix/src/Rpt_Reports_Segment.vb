@@ -33,6 +33,10 @@ Public Class Rpt_Reports_Segment
         End Try
     End Sub
 
+    Private Sub Rpt_Reports_Segment_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_Segment_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim pclsLookUp As New DrateTix.FMerge_LookUp
         With pclsProfitLoss

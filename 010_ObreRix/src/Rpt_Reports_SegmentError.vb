@@ -39,6 +39,10 @@ Public Class Rpt_Reports_SegmentError
         End Try
     End Sub
 
+    Private Sub Rpt_Reports_SegmentError_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     '================================================================
     'Purpose: Initialize the form and control properties
     '================================================================

@@ -36,6 +36,9 @@ Public Class Rpt_Reports_Segment_FinancialStatement
             ' do nothing
         End Try
     End Sub
+    Private Sub Rpt_Reports_Segment_FinancialStatement_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
 #End Region
 
 #Region "Form Control"

@@ -20,6 +20,10 @@ Public Class Rpt_Reports_SysDataError
         End Try
     End Sub
 
+    Private Sub Rpt_Reports_SysDataError_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_SysDataError_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Call pclsRptSysDataError.gf_IntializeForm(Me.cboSystemDataType)
         currentAssemblyFullName = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name

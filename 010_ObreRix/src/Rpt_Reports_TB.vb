@@ -15,6 +15,9 @@ Public Class Rpt_Reports_TB
 
         End Try
     End Sub
+    Private Sub Rpt_Reports_TB_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
 #End Region
 
     Private Sub Rpt_Reports_TB_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -18,6 +18,9 @@ Public Class Rpt_Reports_TBRawData
 
         End Try
     End Sub
+    Private Sub Rpt_Reports_TBRawData_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
     Private Sub Rpt_Reports_TBRawData_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Call pclsRptTBRawData.gf_IntializeForm(cboFromPeriod, cboToPeriod, cboEntity, lblFromPeriod, lblToPeriod, cboLevel)

@@ -16,6 +16,10 @@ Public Class Rpt_Reports_TBRawDataCompare
         End Try
     End Sub
 
+    Private Sub Rpt_Reports_TBRawDataCompare_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_TBRawDataCompare_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.pclsRptReportsTBRawDataCompare.gf_IntializeForm(Me.cboFromPeriod, Me.cboEntity, Me.lblFromPeriod, _
                                                            Me.cboBased, Me.cboCompareVerOne, Me.cboCompareVerTwo, Me.cboView)

@@ -15,6 +15,10 @@ Public Class Rpt_Reports_TB_Acquisition
 
     End Sub
 
+    Private Sub Rpt_Reports_TB_Acquisition_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_TB_Acquisition_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         ' If the user's group may not view this form, it closes as soon as it is shown.

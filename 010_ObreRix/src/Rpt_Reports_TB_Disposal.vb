@@ -7,6 +7,9 @@ Public Class Rpt_Reports_TB_Disposal
         Call pclsTrialBalanceDis.gf_DisposalTBInitialize(Me.cboEntity, Me.cboSelection)
 
     End Sub
+    Private Sub Rpt_Reports_TB_Disposal_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
     Private Sub Rpt_Reports_TB_Disposal_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim blnAllowAccess As Boolean
 
