@@ -243,12 +243,14 @@ Public Class Trx_Entity_InvestingCo
         ' ClickTime = 1 makes tabpDetails_Leave skip its save prompt while the close prompt is
         ' open, so the user is not asked twice.
         ClickTime = 1
-        ' Yes runs the full save-and-close path; mblnDirty is then reset so the form does not
-        ' prompt again.
-        If clsData.gf_CloseForm(Me, Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        ' Yes runs the full save-and-close path; mblnDirty is reset only when the changes are
+        ' discarded, so a failed save still prompts on the next close.
+        Dim dlgResult As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, Me.mblnDirty)
+        If dlgResult = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgResult = Windows.Forms.DialogResult.No Then
+            Me.mblnDirty = "0"
         End If
-        Me.mblnDirty = "0"
         ' Reset so later tab changes prompt again.
         ClickTime = 0
 

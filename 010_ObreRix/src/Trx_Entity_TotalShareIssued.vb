@@ -170,10 +170,12 @@ Public Class Trx_Entity_TotalShareIssued
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgResult As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgResult = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgResult = DialogResult.No Then
+            mblnDirty = clsData.Modified.False
         End If
-        mblnDirty = clsData.Modified.False
         ClickTime = 0
     End Sub
 
