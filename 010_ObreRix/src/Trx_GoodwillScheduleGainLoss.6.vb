@@ -264,13 +264,15 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgAnswer As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgAnswer = Windows.Forms.DialogResult.Yes Then
             ' Answering Yes saves through the Save and Close handler.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgAnswer = Windows.Forms.DialogResult.No Then
+            ' Reset only after No. After Cancel or a failed save the form stays open with its
+            ' edits, so the prompt is raised again.
+            mblnDirty = clsData.Modified.unchange
         End If
-
-        ' Reset whatever the answer, so the prompt is not raised again.
-        mblnDirty = clsData.Modified.unchange
         iClickTime = 0
     End Sub
 

@@ -150,9 +150,14 @@ Partial Class Trx_GoodwillScheduleMain
         ' close runs, so the user is asked once.
         iClickTime = 1
         ' Offers to save only through the close prompt. A Yes runs Save and Close first.
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
-        ' The dirty flag is cleared whatever the answer, so no later prompt fires for this data.
-        mblnDirty = clsData.Modified.No
+        Dim dlgAnswer As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgAnswer = Windows.Forms.DialogResult.Yes Then
+            tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgAnswer = Windows.Forms.DialogResult.No Then
+            ' The dirty flag is cleared only after No; after Cancel or a failed save the form
+            ' stays open and a later close prompts again.
+            mblnDirty = clsData.Modified.No
+        End If
         iClickTime = 0
     End Sub
 

@@ -114,11 +114,13 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
         ' closes, so the user is asked only once.
         iClickTime = 1
 
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then '3.5.0.13 start
+        Dim dlgAnswer As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgAnswer = Windows.Forms.DialogResult.Yes Then '3.5.0.13 start
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgAnswer = Windows.Forms.DialogResult.No Then
+            ' Reset only after No; after Cancel or a failed save the edits stay marked.
+            mblnDirty = False
         End If
-        ' Reset after the prompt so later tab changes prompt again.
-        mblnDirty = False
         iClickTime = 0
     End Sub
 

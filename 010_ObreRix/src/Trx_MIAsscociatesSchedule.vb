@@ -662,14 +662,16 @@ Public Class Trx_MIAsscociatesSchedule
         ' returns early instead of prompting a second time.
         iClickTime = 1
 
-        ' Answering Yes saves and closes. Either way, the flags are cleared afterwards.
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        ' Answering Yes saves and closes. The flags are cleared only after No, so after Cancel or
+        ' a failed save the form stays open with its edits still marked.
+        Dim dlgAnswer As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgAnswer = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgAnswer = Windows.Forms.DialogResult.No Then
+            mblnDirty = clsData.Modified.Unchange
+            ' Set flag
+            blnRecal = False
         End If
-
-        mblnDirty = clsData.Modified.Unchange
-        ' Set flag
-        blnRecal = False
         ' This is reset to 0 in case the form stays open, for example when the user declines or
         ' the save fails. Later tab switches then prompt again.
         iClickTime = 0
