@@ -7,8 +7,8 @@ Partial Public Class Trx_GoodwillScheduleMain
 
     ''' <summary>
     ''' Choosing an entity reloads both percentage lookups and locks every grid until a shareholding
-    ''' percentage is picked. Clearing the entity does the reverse. dgTB3 is not toggled here, only
-    ''' in the shareholding handler.
+    ''' percentage is picked. Clearing the entity disables the percentage lookups and keeps the grids
+    ''' locked. dgTB3 is not toggled here, only in the shareholding handler.
     ''' </summary>
     Private Sub cboEntity_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboEntity.TextChanged
         If Not cboEntity.Text.Trim = "" Then
@@ -30,15 +30,15 @@ Partial Public Class Trx_GoodwillScheduleMain
         Else
             cboPerentageShareHolding.Enabled = False
             cboPercentageInv.Enabled = False
-            dgTB1.Enabled = True
-            dgTB2.Enabled = True
-            dgResult1.Enabled = True
-            dgResult3.Enabled = True
-            dgResult4.Enabled = True
-            dgResult5.Enabled = True
-            dgResult6.Enabled = True
-            dgResult7.Enabled = True
-            dgResult8.Enabled = True
+            dgTB1.Enabled = False
+            dgTB2.Enabled = False
+            dgResult1.Enabled = False
+            dgResult3.Enabled = False
+            dgResult4.Enabled = False
+            dgResult5.Enabled = False
+            dgResult6.Enabled = False
+            dgResult7.Enabled = False
+            dgResult8.Enabled = False
         End If
         ' Both percentages are blanked whichever branch ran, so a percentage picked for the
         ' previous entity is never carried over to the new one.
