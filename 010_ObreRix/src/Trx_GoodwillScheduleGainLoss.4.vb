@@ -335,7 +335,7 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
             If Me.dgTB2.SelectedCells.Count > 0 Then
                 pclsTrxGoodwillScheduleMain.gf_DatagridLookupColumnTB(Me.dgTB2, Me.dgTB2.SelectedCells(0).ColumnIndex)
                 ' Same prefill as the first grid, using this grid's own closing and average rates.
-                If Me.dgTB2.Rows(Me.dgTB2.SelectedCells(0).RowIndex).Cells(4).Value = 0 Then
+                If clsExtended.IsDBNumberNull(Me.dgTB2.Rows(Me.dgTB2.SelectedCells(0).RowIndex).Cells(4).Value) = 0 Then
                     If Me.dgTB2.Rows(Me.dgTB2.SelectedCells(0).RowIndex).Cells(7).Value = "BS" Then
                         'closing rate
                         If clsExtended.IsDBNumberNull(Me.numTB2ClosingRate.Text) > 0 Then

@@ -101,7 +101,7 @@ Partial Public Class Trx_GoodwillScheduleMain
                 ' A zero rate on the row is filled from the header, using the closing rate when
                 ' column 7 is "BS" and the average rate otherwise. A rate the user already keyed
                 ' in is kept.
-                If dgTB1.Rows(dgTB1.SelectedCells(0).RowIndex).Cells(4).Value = 0 Then
+                If IsDBNumberNull(dgTB1.Rows(dgTB1.SelectedCells(0).RowIndex).Cells(4).Value) = 0 Then
                     If dgTB1.Rows(dgTB1.SelectedCells(0).RowIndex).Cells(7).Value = "BS" Then
                         ' The header rate is copied only when positive. ClearForm resets it to
                         ' "0", so no default applies until a rate is entered.
@@ -173,7 +173,7 @@ Partial Public Class Trx_GoodwillScheduleMain
         Try
             If dgTB2.SelectedCells.Count > 0 Then
                 pclsTrxGoodwillScheduleMain.gf_DatagridLookupColumnTB(dgTB2, dgTB2.SelectedCells(0).ColumnIndex)
-                If dgTB2.Rows(dgTB2.SelectedCells(0).RowIndex).Cells(4).Value = 0 Then
+                If IsDBNumberNull(dgTB2.Rows(dgTB2.SelectedCells(0).RowIndex).Cells(4).Value) = 0 Then
                     If dgTB2.Rows(dgTB2.SelectedCells(0).RowIndex).Cells(7).Value = "BS" Then
                         ' The same defaulting as TB1, using the TB2 header rates.
                         If IsDBNumberNull(numTB2ClosingRate.Text) > 0 Then dgTB2.Rows(dgTB2.SelectedCells(0).RowIndex).Cells(4).Value = IsDBNumberNull(numTB2ClosingRate.Text)
@@ -230,7 +230,7 @@ Partial Public Class Trx_GoodwillScheduleMain
         Try
             If dgTB3.SelectedCells.Count > 0 Then
                 pclsTrxGoodwillScheduleMain.gf_DatagridLookupColumnTB(dgTB3, dgTB3.SelectedCells(0).ColumnIndex)
-                If dgTB3.Rows(dgTB3.SelectedCells(0).RowIndex).Cells(4).Value = 0 Then
+                If IsDBNumberNull(dgTB3.Rows(dgTB3.SelectedCells(0).RowIndex).Cells(4).Value) = 0 Then
                     If dgTB3.Rows(dgTB3.SelectedCells(0).RowIndex).Cells(7).Value = "BS" Then
                         ' The same defaulting as TB1, using the TB3 header rates.
                         If IsDBNumberNull(numTB3ClosingRate.Text) > 0 Then dgTB3.Rows(dgTB3.SelectedCells(0).RowIndex).Cells(4).Value = IsDBNumberNull(numTB3ClosingRate.Text)
