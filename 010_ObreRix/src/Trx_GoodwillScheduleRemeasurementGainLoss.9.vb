@@ -293,9 +293,8 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
             numRemainPostAcqReserve.Text = CStr(FormatNumber(CObj(IsDBNumberNull(CObj(dblValue))))) 'Update Text Box accordingly
 
         Catch ex As Exception
-            ' Any failure in the lookup leaves the reserve at 0, so the column is recomputed with
-            ' no reserve.
-            numRemainPostAcqReserve.Text = "0"
+            ' Any failure in the lookup is reported, and the reserve keeps its previous value.
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 

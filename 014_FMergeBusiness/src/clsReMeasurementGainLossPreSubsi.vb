@@ -158,8 +158,7 @@ Public Class clsReMeasurementGainLossPreSubsi
     ''' Returns forex debit minus credit from reversal journals of type
     ''' W_PiecemealAssociatedDisposalDeamed, using 'Data' detail lines for the chosen entity and
     ''' account. blnCurrentYear = False takes journals dated before the start of the year that holds
-    ''' sFinPeriodCode, and True takes journals on or after it. Any error returns 0, the same as
-    ''' having no journals.
+    ''' sFinPeriodCode, and True takes journals on or after it. Any error is reported and returns 0.
     ''' </summary>
     Public Function gf_RetrievePostAcqReserveAmt(ByRef blnCurrentYear As Boolean, ByRef sFinPeriodCode As String, ByRef cboEntity As FMerge_LookUp, _
                             ByRef sFinCOACode As String) As Double
@@ -242,6 +241,7 @@ Public Class clsReMeasurementGainLossPreSubsi
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             gf_RetrievePostAcqReserveAmt = 0
         End Try
     End Function
@@ -250,7 +250,7 @@ Public Class clsReMeasurementGainLossPreSubsi
     ''' Returns a credit balance as a positive number: forex debit minus credit, times -1. It covers
     ''' 'J' journals for the subgroup and aggregate entity on one account, up to and including the
     ''' period, and leaves out the given aggregate code. Example: 100 debit and 600 credit give 500.
-    ''' Errors return 0.
+    ''' Errors are reported and return 0.
     ''' </summary>
     Public Function gf_retrieveAccumulatedImpairmentAmt(ByRef sFinPeriodCode As String, ByRef cboEntity As FMerge_LookUp, _
                             ByRef sSubGroupCode As String, ByRef sFinCOACode As String, ByRef sAggregateCode As String) As Double
@@ -310,6 +310,7 @@ Public Class clsReMeasurementGainLossPreSubsi
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             gf_retrieveAccumulatedImpairmentAmt = 0
         End Try
     End Function
