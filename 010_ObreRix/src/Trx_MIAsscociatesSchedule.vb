@@ -1285,8 +1285,12 @@ Public Class Trx_MIAsscociatesSchedule
             ' At the first row nothing moves. iCurRow changes only after the neighbouring record
             ' is loaded.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinGoodwillCode
                 sFinGoodwillCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinGoodwillCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = clsData.Modified.Unchange
                 ' Set flags
                 blnRecal = False
@@ -1300,8 +1304,12 @@ Public Class Trx_MIAsscociatesSchedule
         Try
             ' The last summary row is Rows.Count - 1, so Down stops there.
             If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then
+                Dim sPrevCode As String = sFinGoodwillCode
                 sFinGoodwillCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinGoodwillCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = clsData.Modified.Unchange
                 ' Set flags
                 blnRecal = False
