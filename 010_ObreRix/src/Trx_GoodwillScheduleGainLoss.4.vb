@@ -306,14 +306,14 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
                         DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value).ToString("N13"))
                     End If
                 End If
-                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(Me.dgTB1, .SelectedCells(0).ColumnIndex, False)
+                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(Me.dgTB1, e.ColumnIndex, False)
                 ' Runs after the cell is reformatted, so the row and the debit and credit totals
                 ' use the formatted values.
-                pclsTrxGoodwillScheduleMain.ForexComputationTB(Me.dgTB1, .SelectedCells(0).RowIndex, Me.cboType.Text("code"), Me.numTB1TotalDebit, Me.numTB1TotalCredit)
+                pclsTrxGoodwillScheduleMain.ForexComputationTB(Me.dgTB1, e.RowIndex, Me.cboType.Text("code"), Me.numTB1TotalDebit, Me.numTB1TotalCredit)
                 ' Only a nonzero rate is formatted again after the computation.
-                If clsExtended.IsDBNumberNull(.Item(4, .SelectedCells(0).RowIndex).Value) <> 0 Then
-                    .Item(4, .SelectedCells(0).RowIndex).Value = _
-                      DrateTix.clsExtend.gf_NumBoxFormatNumber(.Item(4, .SelectedCells(0).RowIndex).Value)
+                If clsExtended.IsDBNumberNull(.Item(4, e.RowIndex).Value) <> 0 Then
+                    .Item(4, e.RowIndex).Value = _
+                      DrateTix.clsExtend.gf_NumBoxFormatNumber(.Item(4, e.RowIndex).Value)
                 End If
             End If
         End With

@@ -26,17 +26,17 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
                     End If
                 End If
 
-                ' From here on the row and column come from SelectedCells(0), not from e. When
-                ' this runs from CellLeave the two can refer to different cells.
-                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB2, .SelectedCells(0).ColumnIndex, False)
+                ' From here on the row and column come from e, so the edited or left cell is
+                ' recomputed whatever the selection.
+                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB2, e.ColumnIndex, False)
 
-                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB2, .SelectedCells(0).RowIndex, cboType.Text("code"), numTB2TotalDebit, numTB2TotalCredit)
+                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB2, e.RowIndex, cboType.Text("code"), numTB2TotalDebit, numTB2TotalCredit)
 
                 ' IsDBNumberNull returns a number here, so the If treats it as a Boolean. Column 4
                 ' is reformatted only when its value is non-zero; a zero or blank value is left as
                 ' it stands.
-                If clsExtended.IsDBNumberNull(.Item(4, .SelectedCells(0).RowIndex).Value) Then
-                    .Item(4, .SelectedCells(0).RowIndex).Value = clsExtend.gf_NumBoxFormatNumber(.Item(4, .SelectedCells(0).RowIndex).Value)
+                If clsExtended.IsDBNumberNull(.Item(4, e.RowIndex).Value) Then
+                    .Item(4, e.RowIndex).Value = clsExtend.gf_NumBoxFormatNumber(.Item(4, e.RowIndex).Value)
                 End If
 
             End If
@@ -77,13 +77,13 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
         If dgResult1.SelectedCells.Count > 0 Then
             dgResult1.SelectedCells(0).ErrorText = ""
             With pclsTrxGoodwillScheduleMain
-                .gf_GetChartOfAccDesc(dgResult1, dgResult1.SelectedCells(0).ColumnIndex, False)
+                .gf_GetChartOfAccDesc(dgResult1, e.ColumnIndex, False)
 
                 ' The row forex computation must come before the debit/credit totals, and the
                 ' totals must come before the RE workings. The workings call is passed several
                 ' text boxes that the totals call also receives, such as txtPostAcqReserveEquity
                 ' and txtOCIItem. Reordering the calls would build the workings from stale totals.
-                .ForexComputationResult(dgResult1, dgResult1.SelectedCells(0).RowIndex, cboType, True)
+                .ForexComputationResult(dgResult1, e.RowIndex, cboType, True)
 
                 'Total Debit and Credit
                 .gf_TotalDebitCredit(cboType, cboPerentageShareHolding, dgResult1, txtPAcquisition, txtAcquisition, _

@@ -142,14 +142,14 @@ Partial Public Class Trx_GoodwillScheduleMain
                         .Rows(e.RowIndex).Cells(e.ColumnIndex).Value = gf_NumBoxFormatNumber(IsDBNumberNull(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value).ToString("N13"))
                     End If
                 End If
-                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB1, .SelectedCells(0).ColumnIndex, False)
+                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB1, e.ColumnIndex, False)
                 ' This runs after the formatting above, so the row and the totals are computed
                 ' from the values as displayed.
-                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB1, .SelectedCells(0).RowIndex, cboType.Text("code"), numTB1TotalDebit, numTB1TotalCredit)
+                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB1, e.RowIndex, cboType.Text("code"), numTB1TotalDebit, numTB1TotalCredit)
 
                 ' A zero rate is not passed through the number-box formatting.
-                If IsDBNumberNull(.Item(4, .SelectedCells(0).RowIndex).Value) <> 0 Then
-                    .Item(4, .SelectedCells(0).RowIndex).Value = gf_NumBoxFormatNumber(.Item(4, .SelectedCells(0).RowIndex).Value)
+                If IsDBNumberNull(.Item(4, e.RowIndex).Value) <> 0 Then
+                    .Item(4, e.RowIndex).Value = gf_NumBoxFormatNumber(.Item(4, e.RowIndex).Value)
                 End If
 
             End If
@@ -205,12 +205,12 @@ Partial Public Class Trx_GoodwillScheduleMain
                         .Rows(e.RowIndex).Cells(e.ColumnIndex).Value = gf_NumBoxFormatNumber(IsDBNumberNull(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value).ToString("N13"))
                     End If
                 End If
-                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB2, .SelectedCells(0).ColumnIndex, False)
+                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB2, e.ColumnIndex, False)
                 ' Totals are written to the TB2 debit and credit boxes.
-                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB2, .SelectedCells(0).RowIndex, cboType.Text("code"), numTB2TotalDebit, numTB2TotalCredit)
+                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB2, e.RowIndex, cboType.Text("code"), numTB2TotalDebit, numTB2TotalCredit)
 
-                If IsDBNumberNull(.Item(4, .SelectedCells(0).RowIndex).Value) <> 0 Then
-                    .Item(4, .SelectedCells(0).RowIndex).Value = gf_NumBoxFormatNumber(.Item(4, .SelectedCells(0).RowIndex).Value)
+                If IsDBNumberNull(.Item(4, e.RowIndex).Value) <> 0 Then
+                    .Item(4, e.RowIndex).Value = gf_NumBoxFormatNumber(.Item(4, e.RowIndex).Value)
                 End If
             End If
         End With
@@ -262,12 +262,12 @@ Partial Public Class Trx_GoodwillScheduleMain
                         .Rows(e.RowIndex).Cells(e.ColumnIndex).Value = gf_NumBoxFormatNumber(IsDBNumberNull(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value).ToString("N13"))
                     End If
                 End If
-                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB3, .SelectedCells(0).ColumnIndex, False)
+                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB3, e.ColumnIndex, False)
                 ' Totals are written to the TB3 debit and credit boxes.
-                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB3, .SelectedCells(0).RowIndex, cboType.Text("code"), numTB3TotalDebit, numTB3TotalCredit)
+                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB3, e.RowIndex, cboType.Text("code"), numTB3TotalDebit, numTB3TotalCredit)
 
-                If IsDBNumberNull(.Item(4, .SelectedCells(0).RowIndex).Value) <> 0 Then
-                    .Item(4, .SelectedCells(0).RowIndex).Value = gf_NumBoxFormatNumber(.Item(4, .SelectedCells(0).RowIndex).Value)
+                If IsDBNumberNull(.Item(4, e.RowIndex).Value) <> 0 Then
+                    .Item(4, e.RowIndex).Value = gf_NumBoxFormatNumber(.Item(4, e.RowIndex).Value)
                 End If
             End If
         End With

@@ -11,8 +11,8 @@ Partial Public Class Trx_GoodwillScheduleMain
 #Region "Event Handlers"
 
     ''' <summary>
-    ''' Recalculates after a dgResult1 edit. Works on the first selected cell rather than the
-    ''' event's cell, and does nothing when no cell is selected.
+    ''' Recalculates after a dgResult1 edit. Works on the event's cell whatever the selection, and
+    ''' does nothing when no cell is selected.
     ''' </summary>
     Private Sub dgResult1_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgResult1.CellEndEdit
         If dgResult1.SelectedCells.Count > 0 Then
@@ -23,8 +23,8 @@ Partial Public Class Trx_GoodwillScheduleMain
             With pclsTrxGoodwillScheduleMain
                 ' The order matters. The account description and this row's forex result are
                 ' computed before the totals, because the totals read every grid.
-                .gf_GetChartOfAccDesc(dgResult1, dgResult1.SelectedCells(0).ColumnIndex, False)
-                .ForexComputationResult(dgResult1, dgResult1.SelectedCells(0).RowIndex, cboType, True)
+                .gf_GetChartOfAccDesc(dgResult1, e.ColumnIndex, False)
+                .ForexComputationResult(dgResult1, e.RowIndex, cboType, True)
                 ' Every edit recomputes all schedules from dgResult1, dgResult3, dgResult4,
                 ' dgResult5, dgResult6 and dgResult8 for the selected entity code and the period
                 ' derived from dtpDate.
@@ -85,8 +85,8 @@ Partial Public Class Trx_GoodwillScheduleMain
             dgResult3.SelectedCells(0).ErrorText = ""
 
             With pclsTrxGoodwillScheduleMain
-                .gf_GetChartOfAccDesc(dgResult3, dgResult3.SelectedCells(0).ColumnIndex, False)
-                .ForexComputationResult(dgResult3, dgResult3.SelectedCells(0).RowIndex, cboType, True)
+                .gf_GetChartOfAccDesc(dgResult3, e.ColumnIndex, False)
+                .ForexComputationResult(dgResult3, e.RowIndex, cboType, True)
                 .gf_TotalDebitCredit(txtGoodwill, txtLocalInvestment, txtMI, cboType, txtMIEx, txtEx, txtInvAss, dgResult1, dgResult3, dgResult4, txtMIMeasuredFairValue, txtGoodwillArising, txtPieAcqNetAmount, chkEnable, rbtnOptionOne, rbtnOptionTwo, cboEntity.Text("Fin_Entity_Main_Code"), CStr(clsExtended.gf_Period(dtpDate.Value)), cboPerentageShareHolding, dgResult5, dgResult6, txtPAcquisition, txtPiecemealAcquisition, txtPiecemealCostofInvestment, txtPiecemealDisposalCompany, txtPiecemealDisposalProceed, txtPiecemealDisposalGroup, numPMDispGoodwillImpairmentAmt, dgResult8, txtResult5Total, txtResult5Percentage, txtResult5Compute, txtResult5Rate, txtResult5MI, txtResultOCI, rbtnAssociates)
 
             End With
@@ -132,8 +132,8 @@ Partial Public Class Trx_GoodwillScheduleMain
             dgResult4.SelectedCells(0).ErrorText = ""
 
             With pclsTrxGoodwillScheduleMain
-                .gf_GetChartOfAccDesc(dgResult4, dgResult4.SelectedCells(0).ColumnIndex, False)
-                .ForexComputationResult(dgResult4, dgResult4.SelectedCells(0).RowIndex, cboType, False)
+                .gf_GetChartOfAccDesc(dgResult4, e.ColumnIndex, False)
+                .ForexComputationResult(dgResult4, e.RowIndex, cboType, False)
                 .gf_TotalDebitCredit(txtGoodwill, txtLocalInvestment, txtMI, cboType, txtMIEx, txtEx, txtInvAss, dgResult1, dgResult3, dgResult4, txtMIMeasuredFairValue, txtGoodwillArising, txtPieAcqNetAmount, chkEnable, rbtnOptionOne, rbtnOptionTwo, cboEntity.Text("Fin_Entity_Main_Code"), CStr(clsExtended.gf_Period(dtpDate.Value)), cboPerentageShareHolding, dgResult5, dgResult6, txtPAcquisition, txtPiecemealAcquisition, txtPiecemealCostofInvestment, txtPiecemealDisposalCompany, txtPiecemealDisposalProceed, txtPiecemealDisposalGroup, numPMDispGoodwillImpairmentAmt, dgResult8, txtResult5Total, txtResult5Percentage, txtResult5Compute, txtResult5Rate, txtResult5MI, txtResultOCI, rbtnAssociates)
 
             End With

@@ -67,8 +67,8 @@ Partial Class Trx_GoodwillScheduleMain
         If dgResult6.SelectedCells.Count > 0 Then
             dgResult6.SelectedCells(0).ErrorText = ""
             With pclsTrxGoodwillScheduleMain
-                .gf_GetChartOfAccDesc(dgResult6, dgResult6.SelectedCells(0).ColumnIndex, False)
-                .ForexComputationResult(dgResult6, dgResult6.SelectedCells(0).RowIndex, cboType, True)
+                .gf_GetChartOfAccDesc(dgResult6, e.ColumnIndex, False)
+                .ForexComputationResult(dgResult6, e.RowIndex, cboType, True)
                 .gf_TotalDebitCredit(txtGoodwill, txtLocalInvestment, txtMI, cboType, txtMIEx, txtEx, txtInvAss, dgResult1, dgResult3, dgResult4, txtMIMeasuredFairValue, txtGoodwillArising, txtPieAcqNetAmount, chkEnable, rbtnOptionOne, rbtnOptionTwo, cboEntity.Text("Fin_Entity_Main_Code"), clsExtended.gf_Period(dtpDate.Value), cboPerentageShareHolding, dgResult5, dgResult6, txtPAcquisition, txtPiecemealAcquisition, txtPiecemealCostofInvestment, txtPiecemealDisposalCompany, txtPiecemealDisposalProceed, txtPiecemealDisposalGroup, numPMDispGoodwillImpairmentAmt, dgResult8, txtResult5Total, txtResult5Percentage, txtResult5Compute, txtResult5Rate, txtResult5MI, txtResultOCI, rbtnAssociates)
             End With
         End If
@@ -111,8 +111,8 @@ Partial Class Trx_GoodwillScheduleMain
         If dgResult7.SelectedCells.Count > 0 Then
             dgResult7.SelectedCells(0).ErrorText = ""
             With pclsTrxGoodwillScheduleMain
-                .gf_GetChartOfAccDesc(dgResult7, dgResult7.SelectedCells(0).ColumnIndex, False)
-                .ForexComputationResult(dgResult7, dgResult7.SelectedCells(0).RowIndex, cboType, True)
+                .gf_GetChartOfAccDesc(dgResult7, e.ColumnIndex, False)
+                .ForexComputationResult(dgResult7, e.RowIndex, cboType, True)
                 .gf_TotalDebitCredit(txtGoodwill, txtLocalInvestment, txtMI, cboType, txtMIEx, txtEx, txtInvAss, dgResult1, dgResult3, dgResult4, txtMIMeasuredFairValue, txtGoodwillArising, txtPieAcqNetAmount, chkEnable, rbtnOptionOne, rbtnOptionTwo, cboEntity.Text("Fin_Entity_Main_Code"), clsExtended.gf_Period(dtpDate.Value), cboPerentageShareHolding, dgResult5, dgResult6, txtPAcquisition, txtPiecemealAcquisition, txtPiecemealCostofInvestment, txtPiecemealDisposalCompany, txtPiecemealDisposalProceed, txtPiecemealDisposalGroup, numPMDispGoodwillImpairmentAmt, dgResult8, txtResult5Total, txtResult5Percentage, txtResult5Compute, txtResult5Rate, txtResult5MI, txtResultOCI, rbtnAssociates)
             End With
         End If
@@ -152,8 +152,8 @@ Partial Class Trx_GoodwillScheduleMain
         If dgResult8.SelectedCells.Count > 0 Then
             dgResult8.SelectedCells(0).ErrorText = ""
             With pclsTrxGoodwillScheduleMain
-                .gf_GetChartOfAccDesc(dgResult8, dgResult8.SelectedCells(0).ColumnIndex, False)
-                .ForexComputationResult(dgResult8, dgResult8.SelectedCells(0).RowIndex, cboType, True)
+                .gf_GetChartOfAccDesc(dgResult8, e.ColumnIndex, False)
+                .ForexComputationResult(dgResult8, e.RowIndex, cboType, True)
                 .gf_TotalDebitCredit(txtGoodwill, txtLocalInvestment, txtMI, cboType, txtMIEx, txtEx, txtInvAss, dgResult1, dgResult3, dgResult4, txtMIMeasuredFairValue, txtGoodwillArising, txtPieAcqNetAmount, chkEnable, rbtnOptionOne, rbtnOptionTwo, cboEntity.Text("Fin_Entity_Main_Code"), clsExtended.gf_Period(dtpDate.Value), cboPerentageShareHolding, dgResult5, dgResult6, txtPAcquisition, txtPiecemealAcquisition, txtPiecemealCostofInvestment, txtPiecemealDisposalCompany, txtPiecemealDisposalProceed, txtPiecemealDisposalGroup, numPMDispGoodwillImpairmentAmt, dgResult8, txtResult5Total, txtResult5Percentage, txtResult5Compute, txtResult5Rate, txtResult5MI, txtResultOCI, rbtnAssociates)
             End With
         End If

@@ -317,8 +317,8 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
 
                 ' Totals and the variance are recomputed after each edit, so the debit, credit and
                 ' variance boxes follow the grid.
-                pclsTrxReversalJournalScheduleMain.gf_GetChartOfAccDesc(dgTB1, .SelectedCells(0).ColumnIndex, "Data")
-                pclsTrxReversalJournalScheduleMain.ForexComputationTB(dgTB1, .SelectedCells(0).RowIndex, cboType.Text("code"), numTB1TotalDebit, numTB1TotalCredit, numVariance)
+                pclsTrxReversalJournalScheduleMain.gf_GetChartOfAccDesc(dgTB1, e.ColumnIndex, "Data")
+                pclsTrxReversalJournalScheduleMain.ForexComputationTB(dgTB1, e.RowIndex, cboType.Text("code"), numTB1TotalDebit, numTB1TotalCredit, numVariance)
 
             End If
 
@@ -375,8 +375,8 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
             If .SelectedCells.Count > 0 Then
                 .SelectedCells(0).ErrorText = ""
                 clsData = pclsTrxReversalJournalScheduleMain
-                clsData.gf_GetChartOfAccDesc(dgResult1, .SelectedCells(0).ColumnIndex, "Result")
-                clsData.ForexComputationResult(dgResult1, .SelectedCells(0).RowIndex, cboType, True)
+                clsData.gf_GetChartOfAccDesc(dgResult1, e.ColumnIndex, "Result")
+                clsData.ForexComputationResult(dgResult1, e.RowIndex, cboType, True)
             End If
         End With
     End Sub
@@ -424,8 +424,8 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
             If .SelectedCells.Count > 0 Then
                 .SelectedCells(0).ErrorText = ""
                 clsData = pclsTrxReversalJournalScheduleMain
-                clsData.gf_GetChartOfAccDesc(dgResult2, .SelectedCells(0).ColumnIndex, "Result")
-                clsData.ForexComputationResult(dgResult2, .SelectedCells(0).RowIndex, cboType, True)
+                clsData.gf_GetChartOfAccDesc(dgResult2, e.ColumnIndex, "Result")
+                clsData.ForexComputationResult(dgResult2, e.RowIndex, cboType, True)
             End If
         End With
     End Sub
