@@ -143,7 +143,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                             iSelectedRows.Cells(3).Tag = IsDBNumberNull(.Item("Fin_Adv_StockCode"))
                             ' An "Exclude all" row greys out and locks the stock code and
                             ' description, because no single item applies.
-                            If .Item("ExcludeAll") = "Yes" Then
+                            If IsDBStrNull(.Item("ExcludeAll")) = "Yes" Then
                                 blnExistsExcludeAll = True
                             Else
                                 blnExistsExcludeAll = False

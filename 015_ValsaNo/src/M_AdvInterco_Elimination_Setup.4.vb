@@ -226,7 +226,7 @@ Out:
 
                             ' Exclude All locks the account cells grey and read-only, since no
                             ' single account applies.
-                            If .Item("ExcludeAll") = "Yes" Then
+                            If IsDBStrNull(.Item("ExcludeAll")) = "Yes" Then
                                 blnExcludeAll = True
                             Else
                                 blnExcludeAll = False
