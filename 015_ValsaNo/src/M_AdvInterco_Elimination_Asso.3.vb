@@ -302,7 +302,11 @@ subExit:
             SplashFrom.LoadingCircle1.Active = False
 
         Catch ex As Exception
-
+            bIsFormLoad = False
+            Cursor = Cursors.Default
+            Application.DoEvents()
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

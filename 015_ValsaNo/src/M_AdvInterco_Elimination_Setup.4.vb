@@ -57,6 +57,11 @@ Out:
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
         Catch ex As Exception
+            bIsFormLoad = False
+            Cursor = Cursors.Default
+            Application.DoEvents()
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
