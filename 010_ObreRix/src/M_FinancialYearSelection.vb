@@ -6,7 +6,6 @@ Public Class M_FinancialYearSelection
     Dim sFiscalYear As String
     Dim sFiscalPeriod As String
     Dim sFiscalQuarter As String
-    Dim sForm As New mdiMain
     Dim CheckExistingChild As Integer = 0
     Dim UserGroup As String
     Dim GroupName As String

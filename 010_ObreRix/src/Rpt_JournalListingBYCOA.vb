@@ -17,7 +17,6 @@ Public Class Rpt_JournalListingBYCOA
     ''' throws, the Catch reports it and clears the flag.
     ''' </summary>
     Dim bIsFromLoad As Boolean = True
-    Dim fMdiForm As New mdiMain
 
 
     Private Sub Rpt_JournalListingBYCOA_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing

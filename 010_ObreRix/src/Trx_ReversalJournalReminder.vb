@@ -5,7 +5,6 @@ Public Class Trx_ReversalJournalReminder
     Inherits bsForm
 
     Private pclsTrxReversalJournalReminder As New FMergeBusiness.clsTrxReversalJournalReminder
-    Private fMdiForm As New mdiMain
     Private pclsWProcessOBTB As New FMergeBusiness.clsWProcessOBTB
     Private pclsJournal As New FMergeBusiness.clsJournalEntry
 
