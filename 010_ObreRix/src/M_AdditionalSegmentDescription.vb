@@ -8,6 +8,10 @@ Public Class M_AdditionalSegmentDescription
     Private iCurRow As Integer
     Private sFinSegmentInfoTranDescCode As String
 
+    Private Sub M_AdditionalSegmentDescription_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_AdditionalSegmentDescription_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strTableName As String = "M_SegmentInfo_TranDesc"
         pclsMAdditionalSegmentDescription.gf_SetMaxlength(Me, strTableName)

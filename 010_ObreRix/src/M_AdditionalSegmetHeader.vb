@@ -25,6 +25,10 @@ Public Class M_AdditionalSegmetHeader
     Private iCurRow As Integer
     Private sFinSegmentInfoHeaderCode As String
 
+    Private Sub M_AdditionalSegmetHeader_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_AdditionalSegmetHeader_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With pclsMAdditionalSegmetHeader
             .gf_SetMaxlength(Me, "M_SegmentInfo_Header", Nothing)

@@ -18,6 +18,10 @@ Public Class M_COAFormula
     Private ClickTime As Integer
 #End Region
 
+    Private Sub M_COAFormula_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region " Form Events "
     Private Sub M_COAFormula_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pclsCOAFormula.gf_SetMaxlength(Me, "M_COAFormula", Nothing)

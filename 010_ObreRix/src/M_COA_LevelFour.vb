@@ -19,6 +19,10 @@ Public Class M_COA_LevelFour
 
 #Region "Form Load Event"
 
+    Private Sub M_COA_LevelFour_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_COA_LevelFour_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         'Get Maximum Length

@@ -21,6 +21,10 @@ Public Class M_COA_LevelThree
 
 #Region "Form Control Methods"
 
+    Private Sub M_COA_LevelThree_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_COA_LevelThree_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Set textboxes max length
         pclsCOALevelThree.gf_SetMaxlength(Me, "M_COA_LevelThree")

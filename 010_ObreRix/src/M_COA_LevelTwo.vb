@@ -10,6 +10,10 @@ Public Class M_COA_LevelTwo
     Private gclsError As New clsError
     Private ClickTime As Integer
 
+    Private Sub M_COA_LevelTwo_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_COA_LevelTwo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.pclsCOALevelTwo.gf_SetMaxlength(Me, "M_COA_LevelTwo", Nothing)
         Me.pclsCOALevelTwo.gf_IntializeForm(Me.dgvSummary, Me.cboLevel1AccountCode, Me.txtAccountCode)

@@ -10,6 +10,10 @@ Public Class M_CurrencyMonthly
     Public mblnDirty = clsData.Modified.No
     Private blnIntialize As Boolean
 
+    Private Sub M_CurrencyMonthly_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_CurrencyMonthly_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pclsCurrencyMonthly.gf_IntializeForm(Me.cboPeriod, Me.lblPeriod)
         pclsCurrencyMonthly.gf_IntializeForm(Me.dgvCurrency, Me.cboPeriod)

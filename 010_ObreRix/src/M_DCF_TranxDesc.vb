@@ -8,6 +8,10 @@ Public Class M_DCF_TranxDesc
     Dim iDeleteDirty, iClickTime, iCurRow As Integer
     Dim sFinCode As String
 
+    Private Sub M_DCF_TranxDesc_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_DCF_TranxDesc_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With pclsMDCFTranxDesc
             .gf_SetMaxlength(Me, Me.Name)

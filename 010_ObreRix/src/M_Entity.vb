@@ -70,6 +70,10 @@ Partial Public Class M_Entity
     Private sCountryData() As String
     Private sRegionData() As String
 
+    Private Sub M_Entity_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ''' <summary>
     ''' Field initializers such as the New clsEntity and the three DataTables run before this body,
     ''' so they already exist when InitializeComponent creates the controls. Any handler fired

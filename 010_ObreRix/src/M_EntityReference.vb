@@ -70,6 +70,10 @@ Partial Public Class M_EntityReference
   Private sCountryData() As String
   Private sRegionData() As String
 
+  Private Sub M_EntityReference_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+      fMdiForm.Dispose()
+  End Sub
+
   ''' <summary>
   ''' InitializeComponent must run before any control field is used, because every control reference
   ''' is Nothing until it does.

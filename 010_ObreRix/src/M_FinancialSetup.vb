@@ -18,6 +18,10 @@ Public Class M_FinancialSetup
     Dim ClickTime As Integer
     Dim checkYearLock As Integer
 
+    Private Sub M_FinancialSetup_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region " Setup "
     Private Sub M_FinancialSetup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         '--- set all text controls maxlength and input data type

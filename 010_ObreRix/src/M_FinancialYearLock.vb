@@ -8,6 +8,10 @@ Public Class M_FinancialYearLock
     Dim icheckYearLock As Integer
     Dim blnFormLoad As Boolean
 
+    Private Sub M_FinancialYearLock_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region "Form Event"
     Private Sub M_FinancialYearLock_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         tabInfomation.TabPages.Remove(tabpSummary)

@@ -17,6 +17,10 @@ Partial Public Class M_GroupAccess
     Private TV As New TreeView
     Private SecGroup As TreeNode
 
+    Private Sub M_GroupAccess_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ''' <summary>
     ''' The grids, checkboxes and group list exist only after InitializeComponent runs, so any
     ''' control setup must follow it.

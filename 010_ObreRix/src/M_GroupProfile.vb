@@ -21,6 +21,10 @@ Public Class M_GroupProfile
 
 #Region " Events "
 
+    Private Sub M_GroupProfile_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_GroupProfile_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With pclsGroupProfile
             .gf_SetMaxlength(Me, "M_GroupProfile", Nothing)

@@ -9,6 +9,10 @@ Public Class M_GroupProfile_CFProfDiscOps
     Private bCellIsChange As Boolean = False
     Private fMdiForm As New mdiMain
 
+    Private Sub M_GroupProfile_CFProfDiscOps_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_GroupProfile_CFProfDiscOps_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         pclsGroupProfileCFProfDiscOps.gf_IntializeForm(txtGroupName, dgvDetails)
         ' Reset only after gf_IntializeForm, because filling the grid fires CellValueChanged,

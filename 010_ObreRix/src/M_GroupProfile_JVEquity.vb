@@ -11,6 +11,10 @@ Public Class M_GroupProfile_JVEquity
 
 #Region "Event"
 
+    Private Sub M_GroupProfile_JVEquity_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region " Form Event"
     Private Sub M_GroupProfile_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With pclsGroupProfileJVEquity

@@ -29,6 +29,10 @@ Public Class M_Industries
 
 #Region "Form Level Events"
 
+    Private Sub M_Industries_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_Industry_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'Sets maximum length of each field according to database

@@ -29,6 +29,10 @@ Public Class M_IndustryGroup
     ''' </summary>
     Dim ClickTime As Integer
 
+    Private Sub M_IndustryGroup_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_IndustryGroup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         With pclsIndustryGroup
             .gf_SetMaxlength(Me, "M_IndustryGroup_Main", Nothing)

@@ -13,6 +13,10 @@ Public Class M_IndustryMainGroup
     ''' </summary>
     Private fMdiForm As New mdiMain
     Private ClickTime As Integer
+
+    Private Sub M_IndustryMainGroup_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
 #Region "class Constructor"
     Public Sub New()
         InitializeComponent()

@@ -10,6 +10,10 @@ Public Class M_Industry_Transfer
 #End Region
 #Region "Form Events"
 
+    Private Sub M_Industry_Transfer_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_Region_Transfer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pclsIndustryTransfer.gf_IntializeForm(cboFromIndustry, cboToIndustry)
         pclsIndustryTransfer.gf_SetMaxlength(Me, "M_IndustryGroup_Main", Nothing)

@@ -20,6 +20,10 @@ Public Class M_JournalMaster
 
 #Region "Form Events"
 
+    Private Sub M_JournalMaster_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_JournalMaster_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pclsJournalMaster.gf_SetMaxlength(Me, "M_JournalMaster", Nothing)
         pclsJournalMaster.gf_IntializeForm(Me.dgvSummary, Me.cboJournalType, Me.txtPrefix, Me.txtRunningNo)

@@ -8,6 +8,10 @@ Public Class M_MainCategory
     Private fMdiForm As New mdiMain
     Dim ClickTime As Integer
 
+    Private Sub M_MainCategory_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_MainCategory_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         With pclsMainCategory
             .gf_SetMaxlength(Me, "M_CashFlow_MainCategory", Nothing)

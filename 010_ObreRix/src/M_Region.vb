@@ -22,6 +22,10 @@ Public Class M_Region
 
 #Region "Form Events"
 
+    Private Sub M_Region_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region "M_Region_Load()"
     Private Sub M_Region_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With pclsRegion

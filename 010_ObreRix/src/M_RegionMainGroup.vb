@@ -30,6 +30,10 @@ Public Class M_RegionMainGroup
 
 #Region "Control Event"
 
+    Private Sub M_RegionMainGroup_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_RegionMainGroup_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '   Call subclass to set maxlength of textbox
         pclsRegionMainGroup.gf_SetMaxlength(Me, Me.Name)

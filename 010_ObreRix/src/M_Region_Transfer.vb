@@ -3,6 +3,10 @@ Public Class M_Region_Transfer
     Private pclsError As New FMergeBusiness.clsError
     Private fMdiForm As New mdiMain
 
+    Private Sub M_Region_Transfer_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_Region_Transfer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' "CL" selects customer location regions and "CA" selects customer asset regions.

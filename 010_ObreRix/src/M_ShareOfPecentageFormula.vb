@@ -18,6 +18,10 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
     Private blnFormLoad As Boolean = False
 #End Region
 
+    Private Sub M_ShareOfPecentageFormula_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region " Form Events "
     Private Sub M_ShareOfPecentageFormula_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         With pclsMShareOfPercentageFormula

@@ -11,6 +11,10 @@ Public Class M_SubCategory
     Dim fMdiForm As New mdiMain
     Dim ClickTime As Integer
 
+    Private Sub M_SubCategory_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_SubCategory_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         With pclsSubCategory
             ' Field maximum lengths are taken from the M_CashFlow_SubCategory table.

@@ -21,6 +21,10 @@ Public Class M_User
 
 #Region "User Form Validation"
 
+    Private Sub M_User_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_User_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim pintUsergroupId As Integer
         ' Set form properties

@@ -21,6 +21,10 @@ Public Class M_UserGroup
 
 #End Region
 
+    Private Sub M_UserGroup_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region "Form Event"
     Private Sub M_UserGroup_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With pclsUserGroup

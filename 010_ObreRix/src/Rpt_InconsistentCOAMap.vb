@@ -11,6 +11,10 @@ Public Class Rpt_InconsistentCOAMap
     Private bIsFromLoad As Boolean = True
     Private fMdiForm As New mdiMain
 
+    Private Sub Rpt_InconsistentCOAMap_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ''' <summary>
     ''' Exceptions are swallowed so that a failed save never stops the form from closing. Only the
     ''' entity and the four check boxes are saved, not the years or periods.

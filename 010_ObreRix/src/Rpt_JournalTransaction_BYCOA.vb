@@ -12,6 +12,10 @@ Public Class Rpt_JournalTransaction_BYCOA
     ''' </summary>
     Dim fMdiForm As New mdiMain
 
+    Private Sub Rpt_JournalTransaction_BYCOA_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_JournalTransaction_BYCOA_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
 

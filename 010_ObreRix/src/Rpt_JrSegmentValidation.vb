@@ -10,6 +10,10 @@ Public Class Rpt_JrSegmentValidation
     Dim sConsoleDefaultDir As String = ""
     Dim currentAssemblyFullName As String = ""
 
+    Private Sub Rpt_JrSegmentValidation_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_JrSegmentValidation_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         currentAssemblyFullName = System.Reflection.Assembly.GetExecutingAssembly.GetName.Name
 

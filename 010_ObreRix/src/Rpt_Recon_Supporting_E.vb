@@ -14,6 +14,10 @@ Public Class Rpt_Recon_Supporting_E
     Dim pclsRptCFEntryReconciliationSupporting As New clsRptCFEntryReconciliationSupporting
     Dim fMdiForm As New mdiMain
 
+    Private Sub Rpt_Recon_Supporting_E_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region "Control Level"
     ''' <summary>
     ''' Only group, entity and the two categories are saved. Errors are swallowed so closing is

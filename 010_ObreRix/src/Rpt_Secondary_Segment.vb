@@ -11,6 +11,10 @@ Public Class Rpt_Secondary_Segment
 
 
 
+    Private Sub Rpt_Secondary_Segment_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Secondary_Segment_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             ' Any failure while saving is ignored, so closing still goes ahead.

@@ -32,6 +32,10 @@ Public Class Trx_AdditionalSegmentation
     Dim dtTable As DataTable
     Private bRetrieveFailed As Boolean
 
+    Private Sub Trx_AdditionalSegmentation_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub rx_AdditionalSegmentation_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ClickTime = 1
     End Sub

@@ -73,6 +73,10 @@ Partial Public Class Trx_CashFlowStatement
     Private lFilter As String
     Private dtTable As DataTable
 
+    Private Sub Trx_CashFlowStatement_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ''' <summary>
     ''' InitializeComponent must run before anything touches the controls declared here. Until it
     ''' assigns them, every WithEvents field is Nothing. A handler bound with a Handles clause

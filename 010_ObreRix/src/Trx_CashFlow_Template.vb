@@ -21,6 +21,10 @@ Public Class Trx_CashFlow_Template
     Private lFilter As String
     Private dtTable As DataTable
 
+    Private Sub Trx_CashFlow_Template_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region " Form "
     Private Sub Trx_CashFlow_Template_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         intClickTime = 1

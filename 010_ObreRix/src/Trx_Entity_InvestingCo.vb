@@ -20,6 +20,10 @@ Public Class Trx_Entity_InvestingCo
     Private fMdiForm As New mdiMain
     Private ClickTime As Integer
 
+    Private Sub Trx_Entity_InvestingCo_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Trx_Entity_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.mblnDirty = "0"
         ' Field lengths come from the "Trx_Investing_Company" definition.

@@ -20,6 +20,10 @@ Public Class Trx_Entity_TotalShareIssued
     Private PrevTotalShare As Decimal
     Private ClickTime As Integer
 
+    Private Sub Trx_Entity_TotalShareIssued_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Trx_Entity_TotalShareIssued_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         mblnDirty = clsData.Modified.False
         ' Delete stays hidden until a loaded record is found to be the entity's latest.

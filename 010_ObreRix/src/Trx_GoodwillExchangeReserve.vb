@@ -54,6 +54,10 @@ Partial Public Class Trx_GoodwillExchangeReserve
 
 #Region " Toolbar "
 
+    Private Sub Trx_GoodwillExchangeReserve_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ' Toolbar Save And Close Button
     Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
 

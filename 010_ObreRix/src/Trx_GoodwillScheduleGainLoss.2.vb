@@ -16,6 +16,10 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
     Private colRemovedTabs As New List(Of TabPage)
     Private blnFormLoad As Boolean = True
 
+    Private Sub Trx_GoodwillScheduleGainLoss_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Public Sub New()
         InitializeComponent()
     End Sub

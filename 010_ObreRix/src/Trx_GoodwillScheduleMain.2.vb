@@ -13,6 +13,10 @@ Partial Public Class Trx_GoodwillScheduleMain
     Dim colRemovedTabs As New List(Of TabPage)
     Private blnFormLoad As Boolean = True
 
+    Private Sub Trx_GoodwillScheduleMain_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Public Sub New()
         InitializeComponent()
     End Sub

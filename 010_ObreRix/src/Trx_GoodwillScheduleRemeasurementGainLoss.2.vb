@@ -22,6 +22,10 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
     Private colRemovedTabs As New List(Of TabPage)
     Private blnFormLoad As Boolean = True
 
+    Private Sub Trx_GoodwillScheduleRemeasurementGainLoss_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ''' <summary>
     ''' Field initializers run before InitializeComponent, so every pcls object exists before any
     ''' control is built.

@@ -60,6 +60,10 @@ Partial Public Class Trx_Interco
     Dim dtCOAContra As DataTable = DsCoa.Tables.Add("COAContra")
     Dim form As New FolderBrowserDialog
 
+    Private Sub Trx_Interco_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ''' <summary>
     ''' Every WithEvents control is Nothing until InitializeComponent returns, so no code that
     ''' touches a control may run ahead of this call.

@@ -19,6 +19,10 @@ Partial Public Class Trx_JournalEntry
     ''' </summary>
     Private iClickTime As Integer
 
+    Private Sub Trx_JournalEntry_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ''' <summary>
     ''' The business objects and the main window exist before InitializeComponent, whose property
     ''' settings already raise the change handlers that use them.

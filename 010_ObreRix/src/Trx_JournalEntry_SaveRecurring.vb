@@ -109,6 +109,10 @@ Public Class Trx_JournalEntry_SaveRecurring
         End If
     End Sub
 
+    Private Sub Trx_JournalEntry_SaveRecurring_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region "Privatecub"
 
 

@@ -12,6 +12,10 @@ Public Class Trx_JournalEntry_Segment
     Public blnSegmet As Boolean = False
     Public sFinJournalCode As String
 
+    Private Sub Trx_JournalEntry_Segment_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ''' <summary>
     ''' Covers closing through the window itself, which skips the toolbar handlers.
     ''' </summary>

@@ -45,6 +45,10 @@ Public Class Trx_JournalEntry_Template
     Public lFilter As String
     Public dtTable As DataTable
 
+    Private Sub Trx_JournalEntry_Template_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ''' <summary>
     ''' intClickTime = 1 makes tabpDetails_Leave skip its save prompt while the form closes.
     ''' </summary>

@@ -62,6 +62,10 @@ Public Class Trx_MIAsscociatesSchedule
 
 #Region "Form Event"
 
+    Private Sub Trx_MIAsscociatesSchedule_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Trx_MIAsscociatesSchedule_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' After the form has closed, a late tabpDetails Leave must not prompt or reinitialise
         ' controls.
