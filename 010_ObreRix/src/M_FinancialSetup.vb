@@ -465,11 +465,11 @@ Public Class M_FinancialSetup
         Dim sType As String
         If intNoofQuater = 1 Then
             If txtFiscalYear.Text = "" Then
-                My.Forms.mdiMain.ErrorProvider.SetError(txtFiscalYear, FMergeBusiness.clsError.resourcesError.GetString("InvalidtxtfiscalYear"))
+                fMdiForm.ErrorProvider.SetError(txtFiscalYear, FMergeBusiness.clsError.resourcesError.GetString("InvalidtxtfiscalYear"))
                 dgvPeriod.Rows.Clear()
                 Exit Sub
             ElseIf dtpSDate.Value >= dtpEDate.Value Then
-                My.Forms.mdiMain.ErrorProvider.SetError(dtpEDate, FMergeBusiness.clsError.resourcesError.GetString("InvalidQuarterE_S_Date"))
+                fMdiForm.ErrorProvider.SetError(dtpEDate, FMergeBusiness.clsError.resourcesError.GetString("InvalidQuarterE_S_Date"))
                 dgvPeriod.Rows.Clear()
                 Exit Sub
             End If

@@ -285,7 +285,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
     End Sub
 
     Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
-        mdiMain.ErrorProvider.Clear()
+        fMdiForm.ErrorProvider.Clear()
         ' ClickTime is 1 while the form is closing. This stops the save prompt on leaving the tab
         ' from appearing again after the close prompt.
         If ClickTime = 1 Then Return

@@ -26,7 +26,7 @@ Public Class Rpt_Reports_BS
             Dim Errorcode As Integer = 0
             mdiMain.Cursor = Cursors.WaitCursor
             With pclsBalanceSheet
-                If .gf_Validate(mdiMain.ErrorProvider, Me.cboFromPeriod, Me.cboGroup, Me.cboEntity, Me.cboLevel, dgReportList, Errorcode) = True Then
+                If .gf_Validate(fMdiForm.ErrorProvider, Me.cboFromPeriod, Me.cboGroup, Me.cboEntity, Me.cboLevel, dgReportList, Errorcode) = True Then
                     With ThreadFormLoading
                         .Priority = ThreadPriority.Highest
                         .IsBackground = True

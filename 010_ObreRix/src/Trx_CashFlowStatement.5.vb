@@ -274,6 +274,7 @@ Partial Public Class Trx_CashFlowStatement
 
     Private Sub tabpDetails_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
         mdiMain.ErrorProvider.Clear()
+        fMdiForm.ErrorProvider.Clear()
         tabCashFlowInput.SelectedIndex = 0
 
         ' ClickTime = 1 skips both the unsaved-changes prompt and the reset.

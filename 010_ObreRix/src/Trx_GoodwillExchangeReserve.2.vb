@@ -82,7 +82,7 @@ Partial Public Class Trx_GoodwillExchangeReserve
 
     Private Sub tabpDetails_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
         Dim sTemp As String = ""
-        My.Forms.mdiMain.ErrorProvider.Clear()
+        fMdiForm.ErrorProvider.Clear()
         ' A value of 1 skips the save prompt and the reset entirely.
         If iClickTime = 1 Then Exit Sub
         If tabInfomation.Focused Then

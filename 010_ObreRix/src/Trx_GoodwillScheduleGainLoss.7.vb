@@ -49,7 +49,7 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
     Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
 
         'binding event when click on Control
-        mdiMain.ErrorProvider.Clear()
+        fMdiForm.ErrorProvider.Clear()
 
         ' When iClickTime is 1 this handler neither prompts nor clears.
         If iClickTime = 1 Then

@@ -232,7 +232,7 @@ Partial Class Trx_GoodwillScheduleMain
     End Sub
 
     Private Sub tabpDetails_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
-        mdiMain.ErrorProvider.Clear()
+        fMdiForm.ErrorProvider.Clear()
         ' Skipped while a close is in progress, to avoid a second prompt.
         If iClickTime = 1 Then Exit Sub
         ' Prompts only when focus has moved to the tab strip, meaning the user clicked another

@@ -202,7 +202,7 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
     End Sub
 
     Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
-        My.Forms.mdiMain.ErrorProvider.Clear()
+        fMdiForm.ErrorProvider.Clear()
 
         ' A close is already in progress and has handled the save prompt.
         If iClickTime = 1 Then

@@ -943,7 +943,7 @@ Public Class Trx_MIAsscociatesSchedule
     Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
 
         Dim PeroidEndDate As String = ""
-        mdiMain.ErrorProvider.Clear()
+        fMdiForm.ErrorProvider.Clear()
 
         ' iClickTime is 1 while the Close button is handled and after the form has closed. Any
         ' Leave raised by closing the form then skips the save prompt and the reset below.
