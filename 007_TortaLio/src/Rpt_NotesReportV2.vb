@@ -338,6 +338,7 @@ Public Class Rpt_NotesReportV2
       Application.DoEvents()
     Catch ex As Exception
       fMdiForm.Cursor = Cursors.Default
+      If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
       MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Try
 

@@ -496,7 +496,7 @@ Public Class Rpt_Budget
                         ' The plan lookup displays Description, so the code is read from its
                         ' Fin_BudgetPlan_Code column. CInt needs that code to be numeric. An empty
                         ' or non-numeric value raises an exception that lands in the Catch below,
-                        ' which only restores the cursor.
+                        ' which restores the cursor, stops the loading circle and shows the error.
                         strPlan = cboPlan.Text("Fin_BudgetPlan_Code")
 
                         ' chkCompare is the switch between the two report families. The
@@ -651,8 +651,8 @@ Public Class Rpt_Budget
                             End If
                         End If
 
-                        ' Reached only when both validations pass. The Catch below restores only
-                        ' the cursor.
+                        ' Reached only when both validations pass. The Catch below also stops the
+                        ' loading circle and shows the error.
                         fMdiForm.Cursor = Cursors.Default
                         SplashFrom.LoadingCircle1.Active = False
                         Application.DoEvents()
@@ -662,6 +662,8 @@ Public Class Rpt_Budget
             End With
         Catch ex As Exception
             fMdiForm.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

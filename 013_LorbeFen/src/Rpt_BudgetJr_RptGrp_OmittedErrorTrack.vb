@@ -35,8 +35,10 @@ Public Class Rpt_BudgetJr_RptGrp_OmittedErrorTrack
             Cursor = Cursors.Default
             Windows.Forms.Application.DoEvents()
         Catch ex As Exception
-            ' Any error is swallowed here and only the cursor is restored.
+            ' On an error the cursor is restored, the loading circle stopped and the error shown.
             Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -351,8 +351,10 @@ Public Class Rpt_BudgetYearRange
                 End If
             End If
         Catch ex As Exception
-            ' On failure only the cursor is reset.
+            ' On failure the cursor is reset, the loading circle stopped and the error shown.
             Me.fMdiForm.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region

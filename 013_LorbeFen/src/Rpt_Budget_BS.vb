@@ -69,8 +69,8 @@ Public Class Rpt_Budget_BS
                                               cboLevel, intError, chkPriorYear, chkPercentage, chkPreviousM, cboPlan, rdAnalysisComparison, cboAdjustmentGroup, chkActualEqualBudget, chkCustomDetailTotalOnly, cboView, Nothing)
                         End If
 
-                        ' Reached only after the report call returns. On an exception, only the
-                        ' cursor is restored.
+                        ' Reached only after the report call returns. On an exception, the Catch
+                        ' restores the cursor, stops the loading circle and shows the error.
                         fMdiForm.Cursor = Cursors.Default
                         Application.DoEvents()
                         GlobalModule.SplashFrom.LoadingCircle1.Active = False
@@ -80,6 +80,8 @@ Public Class Rpt_Budget_BS
 
         Catch ex As Exception
             fMdiForm.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
 

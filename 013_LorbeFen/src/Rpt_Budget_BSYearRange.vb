@@ -47,8 +47,10 @@ Public Class Rpt_Budget_BSYearRange
             End If
             Exit Sub
         Catch ex As Exception
-            ' On failure only the cursor is restored, and the error is dropped.
+            ' On failure the cursor is restored, the loading circle stopped and the error shown.
             fMdiForm.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub Close_Click() Handles tlbBsForm.ToolBarbtnClose_Click

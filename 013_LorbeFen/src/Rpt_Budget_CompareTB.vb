@@ -319,7 +319,7 @@ Public Class Rpt_Budget_CompareTB
                         If Me.rdYearToPeriod.Checked Or Me.rdYearToDate.Checked Then
                             ' Text("Fin_BudgetPlan_Code") reads the hidden plan code of the chosen
                             ' row. CInt throws if no plan row is chosen, and the Catch below then
-                            ' only restores the cursor.
+                            ' restores the cursor, stops the loading circle and shows the error.
                             .gf_ProcessReport(fMdiForm, New Rpt_Container(), Me.cboFromPeriod, Me.cboGroup, Me.cboEntity, Me.chkRemoveZero, Me.chkShowDetail, Me.cboLevel, Me.rdYearToPeriod, Nothing, CInt(Me.cboPlanFrom.Text("Fin_BudgetPlan_Code")), CInt(Me.cboPlanTo.Text("Fin_BudgetPlan_Code")))
                         End If
                         If Me.rdYearToQuarter.Checked Then
@@ -347,6 +347,8 @@ Public Class Rpt_Budget_CompareTB
             End With
         Catch ex As Exception
             fMdiForm.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region

@@ -81,6 +81,8 @@ Public Class Rpt_Budget_Graph
             End If
         Catch ex As Exception
             fMdiForm.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 End Class

@@ -117,6 +117,8 @@ Public Class Rpt_AdvIntercoAsso_UnrealProfit
             Application.DoEvents()
         Catch ex As Exception
             Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -117,8 +117,10 @@ Public Class Rpt_AdvInterco_Details_UnrealProfit
                 System.Windows.Forms.Application.DoEvents()
             End With
         Catch ex As Exception
-            ' Errors are swallowed, but the cursor is still reset.
+            ' On an error the cursor is reset, the loading circle stopped and the error shown.
             Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
 

@@ -110,6 +110,8 @@ Public Class Rpt_AdvInterco_Matrix
             ' Resetting here keeps the wait cursor from sticking when validation or the report
             ' throws.
             Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -145,7 +145,7 @@ Public Class Rpt_AuditAdjustment_Summary
 
     ''' <summary>
     ''' Checks the choice first. The report is then built on this thread, so the progress indicator
-    ''' runs on its own thread. If anything throws, only the cursor is reset.
+    ''' runs on its own thread. If anything throws, the cursor is reset, the loading circle stopped and the error shown.
     ''' </summary>
     Private Sub ProcessClick() Handles tlbBsForm.ToolBarbtnProcess_Click
         Dim th As Threading.Thread
@@ -177,6 +177,8 @@ Public Class Rpt_AuditAdjustment_Summary
             End With
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -231,6 +231,8 @@ Public Class Rpt_CF_EffectExRateChanges_Simulation
             Application.DoEvents()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

@@ -175,6 +175,8 @@ Public Class Rpt_CF_ReconWorking_Acc
 
         Catch ex As Exception
             Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -211,8 +211,10 @@ Public Class Rpt_CF_ReconWorking_SOCF_Activity
             Application.DoEvents()
             Me.Close()
         Catch ex As Exception
-            ' On failure the form stays open and only the cursor is restored.
+            ' On failure the form stays open, the cursor is restored, the loading circle stopped and the error shown.
             Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

@@ -203,8 +203,10 @@ Public Class Rpt_CF_ReconWorking_SubCat_Mov
             Me.Close()
 
         Catch ex As Exception
-            ' On failure only the cursor is reset, and the form stays open.
+            ' On failure the cursor is reset, the loading circle stopped and the error shown; the form stays open.
             Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

@@ -195,6 +195,8 @@ Public Class Rpt_CF_W_Recon_ErrorTrack_Tool
             Application.DoEvents()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region

@@ -214,6 +214,8 @@ Public Class Rpt_DCF_Cat_Formula
         Catch ex As Exception
             ' Restores the cursor when validation or the report throws.
             Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

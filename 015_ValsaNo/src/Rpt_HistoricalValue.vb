@@ -111,6 +111,8 @@ Public Class Rpt_HistoricalValue
             End If
         Catch ex As Exception
             fMdiForm.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

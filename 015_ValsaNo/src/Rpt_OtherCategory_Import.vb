@@ -98,8 +98,10 @@ Public Class Rpt_OtherCategory_Import
                 Application.DoEvents()
             End If
         Catch ex As Exception
-            ' On an error only the cursor is restored.
+            ' On an error the cursor is restored, the loading circle stopped and the error shown.
             fMdiForm.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -330,8 +330,10 @@ Public Class Trx_DataExtractExport_Consol
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
         Catch ex As Exception
-            ' Only the cursor is restored on failure, and the error is not reported.
+            ' On failure the cursor is restored, the loading circle stopped and the error reported.
             Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
             'Response to the error
         End Try
 

@@ -311,6 +311,8 @@ Public Class Trx_DataExtractExport_Consol_Sgmt
             SplashFrom.LoadingCircle1.Active = False
         Catch ex As Exception
             Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
