@@ -73,7 +73,7 @@ Public Class Rpt_KeyFinancialData_ErrorTrackReconciliation
             Call clsRptFormSetting.FormLoad_PreviousFormSetting(Me, Me.Name, False)
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         Finally
             ' The access check runs last in Load, and a refused group closes the form before it is
             ' shown.

@@ -79,6 +79,7 @@ Public Class Rpt_BudgetJr_RptGrp_OmittedErrorTrack
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -125,7 +125,7 @@ Public Class Rpt_Budget_BS
             clsRptFormSetting.gf_initializeCheckBox(chkSaveUponClosing)
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

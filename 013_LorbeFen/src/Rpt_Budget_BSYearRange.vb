@@ -96,7 +96,7 @@ Public Class Rpt_Budget_BSYearRange
 
             Call clsRptFormSetting.gf_initializeCheckBox(chkSaveUponClosing)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -32,7 +32,7 @@ Public Class Rpt_AdvInterco_Details_UnrealProfit
                 Me.Close()
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
