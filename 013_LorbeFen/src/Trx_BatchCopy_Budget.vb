@@ -334,6 +334,8 @@ Public Class Trx_BatchCopy_Budget
         Catch ex As Exception
             Call gf_RollbackTrans()
             fMdiForm.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

@@ -282,6 +282,9 @@ Public Class Trx_CopyBudgetPlan
         Catch ex As Exception
             ' Any exception rolls back the whole copy, including steps that had already succeeded.
             clsConnection.gf_RollbackTrans()
+            fMdiForm.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            pclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

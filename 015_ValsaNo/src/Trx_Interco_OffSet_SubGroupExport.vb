@@ -164,6 +164,8 @@ Public Class Trx_Interco_OffSet_SubGroupExport
             If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
                 Thread.ResetAbort()
             End If
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
 
             'Used to Unlock and refresh the form.
             Thread.Sleep(1000) 'Need one second to allow for frmActiveStatus shutdown.

@@ -407,6 +407,8 @@ Public Class W_AdvIntercoAssoJournalUnrealProf
             End If
         Catch ex As Exception
             Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

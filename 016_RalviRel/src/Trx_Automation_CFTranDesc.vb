@@ -137,6 +137,8 @@ Public Class Trx_Automation_CFTranDesc
             If (System.Threading.Thread.CurrentThread.ThreadState And System.Threading.ThreadState.AbortRequested) <> 0 Then
                 System.Threading.Thread.ResetAbort()
             End If
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
             System.Threading.Thread.Sleep(1000)
             Me.Enabled = True
             Me.BringToFront()

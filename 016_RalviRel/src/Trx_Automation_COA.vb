@@ -82,6 +82,8 @@ Public Class Trx_Automation_COA
             If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
                 Threading.Thread.ResetAbort()
             End If
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
             Threading.Thread.Sleep(1000)
             Me.Enabled = True
             Me.BringToFront()

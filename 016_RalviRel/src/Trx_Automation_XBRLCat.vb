@@ -92,6 +92,8 @@ Public Class Trx_Automation_XBRLCat
             If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
                 Thread.ResetAbort()
             End If
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
             Thread.Sleep(1000)
             Me.Enabled = True
             Me.BringToFront()

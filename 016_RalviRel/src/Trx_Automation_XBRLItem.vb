@@ -138,6 +138,8 @@ Public Class Trx_Automation_XBRLItem
             If TypeOf ex Is ThreadAbortException Then
                 Threading.Thread.ResetAbort()
             End If
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
             System.Threading.Thread.Sleep(1000)
             Me.Enabled = True
             Me.BringToFront()

@@ -81,7 +81,9 @@ Public Class Trx_COAImport_L5L3
                     Exit Sub
                 End If
             Catch ex As Exception
-
+                Me.Cursor = Cursors.Default
+                If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+                gclsError.gf_ErrorHandler(ex)
             End Try
         Finally
         End Try

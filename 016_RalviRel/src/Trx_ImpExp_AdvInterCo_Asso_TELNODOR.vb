@@ -134,11 +134,13 @@ Public Class Trx_ImpExp_AdvInterCo_Asso_TELNODOR
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
-            ' Exceptions end here without a message. The Finally block still restores the cursor
+            ' Exceptions stop the loading circle and are reported. The Finally block restores the cursor
             ' and re-enables the form.
             If (Threading.Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
                 Threading.Thread.ResetAbort()
             End If
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
             Threading.Thread.Sleep(1000)
             Me.Enabled = True
             Me.BringToFront()

@@ -125,6 +125,9 @@ Public Class Trx_Level4Automation
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
