@@ -396,14 +396,16 @@ Public Class Trx_JournalEntry_Template
 
     ''' <summary>
     ''' intClickTime is 1 while the prompt runs so the tab Leave handler does not ask a second time.
-    ''' The dirty flag is cleared whatever the answer.
+    ''' The dirty flag is cleared only on No; after Cancel or a failed save the next close asks again.
     ''' </summary>
     Public Overridable Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         intClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = clsData.Modified.NoModified
         End If
-        mblnDirty = clsData.Modified.NoModified
         intClickTime = 0
     End Sub
 

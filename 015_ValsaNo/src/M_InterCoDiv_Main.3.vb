@@ -315,7 +315,6 @@ Partial Public Class M_InterCoDiv_Main
         iResult = FMergeBusiness.clsData.gf_CloseForm(Me, Me.mblnDirty)
         If iResult = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
-            Me.mblnDirty = Modified.NoValue
         ElseIf iResult = Windows.Forms.DialogResult.No Then
             Me.mblnDirty = Modified.NoValue
         End If

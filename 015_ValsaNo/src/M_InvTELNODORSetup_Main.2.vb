@@ -316,7 +316,6 @@ Partial Public Class M_InvTELNODORSetup_Main
         ' result leaves mblnDirty as it was, so the form stays open with its changes.
         If iResult = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
-            mblnDirty = Modified.No
         ElseIf iResult = DialogResult.No Then
             mblnDirty = Modified.No
         End If

@@ -361,7 +361,6 @@ Partial Public Class M_InvTranSetup_Main
         ' the record stays modified.
         If Result = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
-            mblnDirty = clsData.Modified.No
         ElseIf Result = Windows.Forms.DialogResult.No Then
             'close form
             mblnDirty = clsData.Modified.No

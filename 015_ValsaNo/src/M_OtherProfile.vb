@@ -66,9 +66,8 @@ Public Class M_OtherProfile
 
         Else
             Me.Close()
+            mblnDirty = 0
         End If
-
-        mblnDirty = 0
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
