@@ -305,7 +305,7 @@ Public Class M_NTFS_CategoryType
         Else
             pclsMNotesCategoryType.gf_ClearForm(Me)
             pclsMNotesCategoryType.gf_IntializeForm(Me.dgvSummary)
+            mblnDirty = 0
         End If
-        mblnDirty = 1
     End Sub
 End Class

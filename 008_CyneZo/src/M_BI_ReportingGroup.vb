@@ -208,8 +208,8 @@ Public Class M_BI_ReportingGroup
                 Call tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 Call ClearForm()
+                mblnDirty = clsData.Modified.NoAction
             End If
-            mblnDirty = clsData.Modified.Dirty
         End If
     End Sub
 

@@ -234,9 +234,8 @@ Public Class M_DCF_TranxDesc
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsMDCFTranxDesc.gf_ClearForm(Me)
+                mblnDirty = clsData.Modified.No
             End If
-
-            mblnDirty = clsData.Modified.Yes
         End If
     End Sub
 

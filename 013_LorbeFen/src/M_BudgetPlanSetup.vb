@@ -261,10 +261,8 @@ Public Class M_BudgetPlanSetup
                 Me.tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsBudgetPlanSetup.gf_ClearForm(Me)
+                mblnDirty = Modified.Unmodified
             End If
-
-            'Mark form as modified
-            mblnDirty = Modified.Modified
         End If
     End Sub
 End Class

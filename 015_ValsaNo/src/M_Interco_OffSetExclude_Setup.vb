@@ -235,8 +235,8 @@ Public Class M_Interco_OffSetExclude_Setup
                 bIsFormLoad = True
                 ClearForm()
                 bIsFormLoad = False
+                mblnDirty = clsData.Modified.UnModified
             End If
-            mblnDirty = clsData.Modified.Dirty
         End If
     End Sub
 

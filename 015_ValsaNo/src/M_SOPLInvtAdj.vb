@@ -270,7 +270,7 @@ Public Class M_SOPLInvtAdj
                     .gf_ClearForm(Me)
                     .gf_IntializeForm(dgvSummary, cboOpenInv, cboCloseInv)
                     iDeleteDirty = 0
-                    mblnDirty = Modified.Yes
+                    mblnDirty = Modified.No
                 End With
             End If
         End If

@@ -251,8 +251,8 @@ Public Class M_XBRL_Set
         Else
             pclsMXBRLSet.gf_ClearForm(Me)
             pclsMXBRLSet.gf_IntializeForm(dgvSummary, cboCurrency, cboMethodBS, cboMethodPL)
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.Yes
     End Sub
 
 End Class

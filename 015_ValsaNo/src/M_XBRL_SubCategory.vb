@@ -318,9 +318,8 @@ Public Class M_XBRL_SubCategory
             pclsMXBRLSubCategory.gf_ClearForm(Me)
             pclsMXBRLSubCategory.gf_IntializeForm(dgvSummary, cboXBRLSet)
             gs_ClearForm()
+            mblnDirty = Modified.No
         End If
-
-        mblnDirty = Modified.Yes
 
     End Sub
 

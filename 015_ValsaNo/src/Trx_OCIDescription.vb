@@ -280,8 +280,8 @@ Public Class Trx_OCIDescription
             tlbBsForm_ToolBarbtnSaveNNew_Click()
         Else
             pclsOtherCategory.gf_ClearForm(Me)
+            mblnDirty = clsData.Modified.No
         End If
-        mblnDirty = clsData.Modified.Yes
     End Sub
 #End Region
 

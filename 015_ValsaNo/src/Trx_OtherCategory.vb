@@ -336,8 +336,8 @@ Public Class Trx_OtherCategory
             Else
                 'When No, data is not saved, therefore all the datas inside will be clear
                 pclsOtherCategory.gf_ClearForm(Me)
+                mblnDirty = clsData.Modified.No 'Reset Form Dirty Flag
             End If
-            mblnDirty = clsData.Modified.Yes 'Set Form Dirty Flag
         End If
 
     End Sub
