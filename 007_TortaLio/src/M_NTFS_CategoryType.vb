@@ -37,6 +37,7 @@ Public Class M_NTFS_CategoryType
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         ' An empty code means no stored record is loaded on the form.
         sFinCategoryTypeCode = ""
+        iDeleteDirty = 0
 
         'clear data on form
         pclsMNotesCategoryType.gf_ClearForm(Me)
@@ -104,6 +105,7 @@ Public Class M_NTFS_CategoryType
             .gf_ClearForm(Me)
             .gf_IntializeForm(Me.dgvSummary)
             sFinCategoryTypeCode = ""
+            iDeleteDirty = 0
             txtMainCategoryCode.Focus()
             mblnDirty = 0
         End With

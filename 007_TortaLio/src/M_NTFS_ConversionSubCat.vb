@@ -201,6 +201,7 @@ Public Class M_NTFS_ConversionSubCat
         '   Initialize table primary key for saving.
         '-------------------------------------------------------------------------------
         Me.sFinSubCategoryCode = ""
+        Me.iDeleteDirty = 0
         Me.pclsMNTFSConversionSubCat.gf_ClearForm(Me)
         '-------------------------------------------------------------------------------
         '   Clear and disable the sub category lookup.
@@ -291,6 +292,7 @@ Public Class M_NTFS_ConversionSubCat
                 Me.pclsMNTFSConversionSubCat.gf_IntializeForm(Me.dgvSummary, Me.cboNTFSConversion, Me.cboMainCategory)
                 ' The key is cleared so that a later save cannot target the deleted record.
                 Me.sFinSubCategoryCode = ""
+                Me.iDeleteDirty = 0
                 Me.mblnDirty = clsData.Modified.No
                 Me.tabInfomation.SelectTab("tabpSummary")
             End If
@@ -394,6 +396,7 @@ Public Class M_NTFS_ConversionSubCat
         Me.pclsMNTFSConversionSubCat.gf_IntializeForm(Me.dgvSummary, Me.cboNTFSConversion, Me.cboMainCategory)
         ' The empty key makes the next save a new record.
         Me.sFinSubCategoryCode = ""
+        Me.iDeleteDirty = 0
         Me.cboNTFSConversion.Focus()
         ' This comes after the clears and the refill, whose text changes set mblnDirty to Yes.
         Me.mblnDirty = clsData.Modified.No

@@ -133,6 +133,7 @@ Public Class M_NTFS_ConversionSubTranx
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
 
         sFinSubCategoryCode = ""
+        iDeleteDirty = 0
         pclsMNTFSConversionSubTranx.gf_ClearForm(Me)
         pf_ClearForm()
         tabInfomation.SelectTab("tabpDetails")
@@ -187,6 +188,7 @@ Public Class M_NTFS_ConversionSubTranx
                         pf_ClearForm()
                         pclsMNTFSConversionSubTranx.gf_IntializeForm(dgvSummary, cboNTFSConversion, cboMainCategory)
                         sFinSubCategoryCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = clsData.Modified.No
                         tabInfomation.SelectTab("tabpSummary")
 
@@ -235,6 +237,7 @@ Public Class M_NTFS_ConversionSubTranx
                         pf_ClearForm()
                         pclsMNTFSConversionSubTranx.gf_IntializeForm(dgvSummary, cboNTFSConversion, cboMainCategory)
                         sFinSubCategoryCode = ""
+                        iDeleteDirty = 0
                         cboNTFSConversion.Focus()
                         mblnDirty = clsData.Modified.No
                     End If

@@ -84,6 +84,7 @@ Public Class M_NTFS_MainCategory
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinMainCategoryCode = ""
+        iDeleteDirty = 0
         pclsMNotesMainCategory.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         Call pf_ClearForm()
@@ -149,6 +150,7 @@ Public Class M_NTFS_MainCategory
                     ' Reloads the grid so the saved record appears in the summary.
                     .gf_IntializeForm(Me.dgvSummary, Me.cboType)
                     sFinMainCategoryCode = ""
+                    iDeleteDirty = 0
                     txtMainCategoryCode.Focus()
                     mblnDirty = False
                 End If

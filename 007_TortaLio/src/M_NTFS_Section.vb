@@ -41,6 +41,7 @@ Public Class M_NTFS_Section
     End Sub
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinNotesSectionCode = ""
+        iDeleteDirty = 0
 
         With pclsMNotesSection
             .gf_ClearForm(Me)
@@ -103,6 +104,7 @@ Public Class M_NTFS_Section
                     .gf_ClearForm(Me)
                     .gf_IntializeForm(dgvSummary)
                     sFinNotesSectionCode = ""
+                    iDeleteDirty = 0
                     txtMainCategoryCode.Focus()
                     mblnDirty = Modified.No
                 End If

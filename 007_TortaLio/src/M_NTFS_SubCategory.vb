@@ -100,6 +100,7 @@ Public Class M_NTFS_SubCategory
         '       i.e. txtFirstName/txtTransType
         '   3.  Make tabpDetails as Active Tab
         sFinSubCategoryCode = ""
+        iDeleteDirty = 0
         pclsMNotesSubCategory.gf_ClearForm(Me)
         pf_ClearForm()
         tabInfomation.SelectTab("tabpDetails")
@@ -180,6 +181,7 @@ Public Class M_NTFS_SubCategory
                             ' The grid is reloaded so the deleted row disappears from the summary.
                             pclsMNotesSubCategory.gf_IntializeForm(Me.dgvSummary, Me.cboMainCategory)
                             sFinSubCategoryCode = ""
+                            iDeleteDirty = 0
                             mblnDirty = FMergeBusiness.clsData.Modified.None
                             tabInfomation.SelectTab("tabpSummary")
                         End If
@@ -239,6 +241,7 @@ Public Class M_NTFS_SubCategory
                         'Refresh the Summary grid
                         .gf_IntializeForm(Me.dgvSummary, Me.cboMainCategory)
                         sFinSubCategoryCode = ""
+                        iDeleteDirty = 0
 
                         'Focus on dedicated control i.e. txtFirstName/txtTransType
                         txtSubCategoryCode.Focus()

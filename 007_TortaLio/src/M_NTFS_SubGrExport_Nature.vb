@@ -110,6 +110,7 @@ Public Class M_NTFS_SubGrExport_Nature
         'ClearForm
         pclsMNTFSSubGrExportNature.gf_ClearForm(Me)
         sFinCode = ""
+        iDeleteDirty = 0
 
         'InitilaizeForm
         bIsLoadForm = True

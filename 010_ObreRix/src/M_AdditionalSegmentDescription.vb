@@ -50,6 +50,7 @@ Public Class M_AdditionalSegmentDescription
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinSegmentInfoTranDescCode = ""
+        DeleteDirty = 0
         pclsMAdditionalSegmentDescription.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         txtCode.Focus()
@@ -124,6 +125,7 @@ Public Class M_AdditionalSegmentDescription
                         ' The key is blanked the same way the add handler does before a fresh
                         ' entry.
                         sFinSegmentInfoTranDescCode = ""
+                        DeleteDirty = 0
                         txtCode.Focus()
                     End If
                 End If

@@ -46,6 +46,7 @@ Public Class M_AdditionalSegmetHeader
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         ' An empty code makes the next save add a new record.
         sFinSegmentInfoHeaderCode = ""
+        DeleteDirty = Modified.No
         pclsMAdditionalSegmetHeader.gf_ClearForm(Me)
         Me.tabInfomation.SelectTab("tabpDetails")
         txtCode.Focus()
@@ -123,6 +124,7 @@ Public Class M_AdditionalSegmetHeader
                         mblnDirty = Modified.No
                         ' Clear the code after saving so the next save adds a new record.
                         sFinSegmentInfoHeaderCode = ""
+                        DeleteDirty = Modified.No
                         txtCode.Focus()
                     End If
                 End If

@@ -202,6 +202,7 @@ Public Class M_COA_LevelFour
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        DeleteDirty = 0
         sFinCOACopyCode = ""
 
         pclsCOA_LevelFour.gf_ClearForm(Me)

@@ -77,6 +77,7 @@ Public Class M_COA_LevelThree
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         'new button
         sFinCode = ""
+        DeleteDirty = 0
         sFinCopyCode = ""
         pclsCOALevelThree.gf_ClearForm(Me)
         Me.tabInfomation.SelectTab("tabpDetails")
@@ -146,6 +147,7 @@ Public Class M_COA_LevelThree
                     pclsCOALevelThree.gf_ClearForm(Me)
                     Me.txtAccountCode.Focus()
                     sFinCode = ""
+                    DeleteDirty = 0
 
                     If sFinCopyCode <> "" Then
                         ' When saving a copy, the source record is reloaded and only the account
@@ -244,6 +246,7 @@ Public Class M_COA_LevelThree
                     ' save does not overwrite the source.
                     sFinCopyCode = sFinCode
                     sFinCode = ""
+                    DeleteDirty = 0
                     Me.txtAccountCode.Text = ""
                     mblnDirty = 0
                     Me.txtAccountCode.Focus()

@@ -55,6 +55,7 @@ Public Class M_COA_LevelTwo
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         Me.sFinCode = ""
+        Me.DeleteDirty = 0
         ' Clearing the boxes raises TextChanged, which marks the form dirty, so the flag is reset
         ' after the clear.
         Me.pclsCOALevelTwo.gf_ClearForm(Me)
@@ -107,6 +108,7 @@ Public Class M_COA_LevelTwo
                     .gf_IntializeForm(Me.dgvSummary, Me.cboLevel1AccountCode, Me.txtAccountCode)
                     .gf_ClearForm(Me)
                     Me.sFinCode = ""
+                    Me.DeleteDirty = 0
                     Me.cboLevel1AccountCode.Focus()
                     mblnDirty = clsData.Modified.NOTDIRTY
                 End If

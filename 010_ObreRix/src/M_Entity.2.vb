@@ -92,6 +92,7 @@ Partial Public Class M_Entity
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         ' An empty code marks the record as new.
         sFinEntityMainCode = ""
+        DeleteDirty = 0
         With pclsEntity
             ' Re-runs the same setup as Load, so a new entry starts from freshly loaded lookups
             ' and grids.

@@ -108,6 +108,7 @@ Partial Public Class M_Entity
                     ' Without this, the next Save would pass the previous entity's code to
                     ' gf_Validate and gf_SaveRecord.
                     sFinEntityMainCode = ""
+                    DeleteDirty = 0
 
                     ' After save-and-new, focus returns to the entity ID box, ready for the
                     ' next entry.

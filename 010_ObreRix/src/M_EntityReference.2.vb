@@ -48,6 +48,7 @@ Partial Public Class M_EntityReference
         ' An empty sFinCode marks a new record. Validation, save and delete all receive it, so it
         ' must be cleared whenever the form is reset for entry.
         sFinCode = ""
+        iDeleteDirty = 0
         pclsMEntityReference.gf_IntializeForm(dgvSummary, txtCode, txtShortDescription, dgvRegion, dgvCountry, dgvBusinessType, cboDefaultCustLoc, cboDefaultCustAssets, cboDefaultBusiness, cboCurrency)
         ClearForm()
         tabInfomation.SelectTab("tabpDetails")
@@ -156,6 +157,7 @@ Partial Public Class M_EntityReference
                     ClearForm()
                     chkLockUnselectVisibility(False)
                     sFinCode = ""
+                    iDeleteDirty = 0
                     txtCode.Focus()
                     mblnDirty = 0
                 End If
@@ -195,6 +197,7 @@ Partial Public Class M_EntityReference
                             pclsMEntityReference.gf_IntializeForm(dgvSummary, txtCode, txtShortDescription, dgvRegion, dgvCountry, dgvBusinessType, cboDefaultCustLoc, cboDefaultCustAssets, cboDefaultBusiness, cboCurrency)
                             .gf_ClearForm(Me)
                             sFinCode = ""
+                            iDeleteDirty = 0
                             ClearForm()
                             chkLockUnselectVisibility(False)
                             mblnDirty = 0

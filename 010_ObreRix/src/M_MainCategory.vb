@@ -31,6 +31,7 @@ Public Class M_MainCategory
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinMainCategoryCode = ""
+        DeleteDirty = 0
         Call pclsMainCategory.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         txtMainCategoryCode.Focus()
@@ -81,6 +82,7 @@ Public Class M_MainCategory
                     Call .gf_IntializeForm(dgvSummary)
                     Call .gf_ClearForm(Me)
                     sFinMainCategoryCode = ""
+                    DeleteDirty = 0
                     txtMainCategoryCode.Focus()
                     mblnDirty = FMergeBusiness.clsData.Modified.NotModify
                 End If

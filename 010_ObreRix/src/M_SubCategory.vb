@@ -74,6 +74,7 @@ Public Class M_SubCategory
         ' Both keys are cleared so that save and delete no longer refer to the record opened
         ' earlier.
         sFinSubCategoryCode = ""
+        DeleteDirty = 0
         sFinMainCategoryCode = ""
         pclsSubCategory.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
@@ -120,6 +121,7 @@ Public Class M_SubCategory
                         .gf_IntializeForm(Me.dgvSummary, cboMainCategory)
                         .gf_ClearForm(Me)
                         sFinSubCategoryCode = ""
+                        DeleteDirty = 0
                         sFinMainCategoryCode = ""
                         mblnDirty = clsData.Modified.Clean
                         tabInfomation.SelectTab("tabpSummary")
@@ -149,6 +151,7 @@ Public Class M_SubCategory
                     .gf_IntializeForm(Me.dgvSummary, cboMainCategory)
                     .gf_ClearForm(Me)
                     sFinSubCategoryCode = ""
+                    DeleteDirty = 0
                     sFinMainCategoryCode = ""
                     txtSubCategoryCode.Focus()
                     mblnDirty = clsData.Modified.Clean

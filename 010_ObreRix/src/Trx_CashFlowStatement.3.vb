@@ -393,6 +393,7 @@ Partial Public Class Trx_CashFlowStatement
 
         ' This is cleared so the form no longer refers to a previously opened record.
         sFinCode = ""
+        DeleteDirty = 0
 
         ' Change tracking is suppressed while the form is cleared and set up again.
         bIsLoadForm = True

@@ -193,6 +193,7 @@ Partial Public Class Trx_CashFlowStatement
                         Me.pclsCashFlowStatement.gf_IntializeForm(Me.dgvSummary, Me.cboPeriod, Me.cboGroup, Me.cboEntity, Me.cboMainCat, Me.dgvCashFlowMovement, Me.dgvTransferInOut, Me.dgvNonCashIncome, Me.cboCashFlowHeader, Me.lblPeriod, Me.dgvMIAcqDisp)
                         Me.tabInfomation.SelectTab("tabpDetails")
                         Me.sFinCode = ""
+                        Me.DeleteDirty = 0
                         Me.ClearForm()
                         Me.bIsLoadForm = False
                         Me.cboPeriod.Focus()

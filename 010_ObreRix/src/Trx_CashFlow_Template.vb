@@ -469,6 +469,7 @@ Public Class Trx_CashFlow_Template
 #Region " Common Events "
     Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
         sFinTemplateCode = ""
+        intDeleteDirty = 0
         Me.sUseRecuringFinTemplateCode = ""
         With Me.pclsCashFlowTemplate
             Call .gf_ClearForm(Me)

@@ -103,6 +103,7 @@ Public Class Trx_Entity_InvestingCo
         tabInfomation.SelectTab("tabpDetails")
         Call ClearForm()
         sEntityHistoryCode = ""
+        DeleteDirty = "0"
         sFinEntityMainCode = ""
         cboEntity.Enabled = True
         Me.mblnDirty = "0"
@@ -156,6 +157,7 @@ Public Class Trx_Entity_InvestingCo
                                 Call .gf_IntializeForm(dgvSummary, cboEntity, cboInvestingCo, cboInvestingCompanyName)
                                 Call ClearForm()
                                 sEntityHistoryCode = ""
+                                DeleteDirty = "0"
                                 sFinEntityMainCode = ""
                                 Me.mblnDirty = "0"
                                 tabInfomation.SelectTab("tabpSummary")
@@ -194,6 +196,7 @@ Public Class Trx_Entity_InvestingCo
                     Call ClearForm()
                     cboEntity.Focus()
                     sEntityHistoryCode = ""
+                    DeleteDirty = "0"
                     sFinEntityMainCode = ""
                     Me.mblnDirty = "0"
                 End If

@@ -165,6 +165,7 @@ Public Class Trx_Entity_TotalShareIssued
                     Call ClearForm()
                     cboEntity.Focus()
                     sFinEntityMainCode = ""
+                    DeleteDirty = 0
                     sEntityHistoryCode = ""
                     mblnDirty = clsData.Modified.False
                 End If

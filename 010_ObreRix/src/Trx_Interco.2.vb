@@ -235,6 +235,7 @@ Partial Public Class Trx_Interco
             ' Codes are emptied after a successful delete, so the form no longer points at the
             ' deleted rule.
             sInterCoCode = ""
+            DeleteDirty = 0
             sInterCoCopyCode = ""
             mblnDirty = Modified.Unchanged
             tabInfomation.SelectTab("tabpSummary")

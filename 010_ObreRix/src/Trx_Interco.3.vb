@@ -89,6 +89,7 @@ Partial Public Class Trx_Interco
                                 ' Clearing the code makes the next save create a new rule instead
                                 ' of updating the one just saved.
                                 sInterCoCode = ""
+                                DeleteDirty = 0
                                 ' sInterCoCopyCode is never cleared here. After a Copy, every
                                 ' further Save and New reloads the same source rule with a blank
                                 ' description.
@@ -145,6 +146,7 @@ Partial Public Class Trx_Interco
                     ' save inserts a new rule from the values still on screen.
                     sInterCoCopyCode = sInterCoCode
                     sInterCoCode = ""
+                    DeleteDirty = 0
                     txtIntercoDesc.Text = ""
                     mblnDirty = clsData.Modified.Clean
                     txtIntercoDesc.Focus()

@@ -13,6 +13,7 @@ Partial Public Class Trx_Interco
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         ' Blank codes mean the next save creates a new rule rather than updating or copying one.
         sInterCoCode = ""
+        DeleteDirty = 0
         sInterCoCopyCode = ""
         bIsFormLoad = True
 

@@ -274,6 +274,7 @@ Public Class Trx_JournalEntry_Template
 
     Public Overridable Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
         sFinJournalTemplateCode = ""
+        intDeleteDirty = 0
         sUseRecuringFinTemplateCode = ""
 
         bIsLoadForm = True

@@ -399,6 +399,7 @@ Public Class Trx_MIAsscociatesSchedule
         ' Clear form
         pclsTrxMIAsscociatesSchedule.gf_ClearForm(Me)
         sFinGoodwillCode = ""
+        iDeleteDirty = 0
 
         ' Initialize Form
         pclsTrxMIAsscociatesSchedule.gf_IntializeForm(dgvSummary, cboEntity, cboGroup, cboType _

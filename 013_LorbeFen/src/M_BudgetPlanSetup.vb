@@ -31,6 +31,7 @@ Public Class M_BudgetPlanSetup
         ' An empty sFinCode means no existing entry is loaded. It is cleared the same way after
         ' Save and New, and after saving during navigation.
         sFinCode = ""
+        DeleteDirty = 0
         pclsBudgetPlanSetup.gf_ClearForm(Me)
         Me.tabInfomation.SelectTab("tabpDetails")
         mblnDirty = Modified.Unmodified
@@ -84,6 +85,7 @@ Public Class M_BudgetPlanSetup
                     .gf_ClearForm(Me)
                     'Set to save new 
                     sFinCode = ""
+                    DeleteDirty = 0
                     'display the transaction no modified
                     mblnDirty = Modified.Unmodified
                 End If

@@ -187,6 +187,7 @@ Public Class Trx_Budget_JEntry_Template
     End Sub
     Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
         sFinJournalTemplateCode = ""
+        intDeleteDirty = 0
         ' bIsLoadForm is held True around the clear so grid changes are not taken as edits.
         ' mblnDirty is set last because the TextChanged handlers set it to Yes.
         sUseRecuringFinTemplateCode = ""

@@ -188,6 +188,7 @@ Public Class M_AdvInterCo_Stock_Setup
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         'declare Form Variables and property variables
         sFinCode = ""                                           'set Auto Generate Code as empty
+        iDeleteDirty = 0
         sFinCOACopyCode = ""                                    '*01 Initailly, Copy Code is empty
         pclsMAdvInterCoStockSetup.gf_ClearForm(Me)         'Clear Form
         pclsMAdvInterCoStockSetup.gf_IntializeForm(dgvSummary, cboSales, cboPurchase, cboInventory _

@@ -65,6 +65,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                 ' Clearing the code after the save means the next save creates a new rule rather
                 ' than updating the one just saved.
                 sInterCoCode = ""
+                iDeleteDirty = 0
 
                 ' Copy Mode implies Save and New is like a "Save As".
                 If sInterCoCopyCode <> "" Then
@@ -143,6 +144,7 @@ subExit:
 
                 ' InterCompany Code is empty (we are doing a new save).
                 sInterCoCode = ""
+                iDeleteDirty = 0
 
                 ' Intercompany description is empty (we are doing a new save).
                 txtIntercoDesc.Text = ""

@@ -246,6 +246,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         ' Empty codes make the form act on a new record rather than an existing one.
         sInterCoCode = ""
+        iDeleteDirty = 0
         sInterCoCopyCode = ""
         ' The flag stays True across ClearForm and the show-all change, and it is lowered before
         ' the lock checkboxes are set.

@@ -121,6 +121,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                         ' The code is cleared before any copy data is loaded, so the next save
                         ' inserts a new setup instead of overwriting the one just saved.
                         sInterCoCode = ""
+                        iDeleteDirty = IntegrityFlag.False
                         'Copy
                         If sInterCoCopyCode <> "" Then
                             ' sInterCoCopyCode is not cleared here, so every later Save and New
@@ -183,6 +184,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                     ' the next save stores the data as a new setup.
                     sInterCoCopyCode = sInterCoCode
                     sInterCoCode = ""
+                    iDeleteDirty = IntegrityFlag.False
                     txtIntercoDesc.Text = ""
                     'DirtyFlag
                     mblnDirty = IntegrityFlag.False

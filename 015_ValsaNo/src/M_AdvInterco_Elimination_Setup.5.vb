@@ -329,6 +329,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         ' Blank codes mean the next save creates a new setup rather than updating or copying one.
         sInterCoCode = ""
+        iDeleteDirty = IntegrityFlag.False
         sInterCoCopyCode = ""
         ' bIsFormLoad stays True while the form is cleared and the show-all box is set. It is
         ' turned off before the lock boxes and focus are set.

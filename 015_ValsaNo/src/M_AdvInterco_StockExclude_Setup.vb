@@ -137,6 +137,7 @@ Public Class M_AdvInterco_StockExclude_Setup
                         ClearForm()
                         bIsFormLoad = False
                         sInterCoCode = ""
+                        iDeleteDirty = 0
 
                         ' After Save & New from a copy, the source set is loaded again into the
                         ' fresh form. The code box is refilled from the source and only the
@@ -187,6 +188,7 @@ Public Class M_AdvInterco_StockExclude_Setup
                     ' save treat the grid contents as a new set.
                     sInterCoCopyCode = sInterCoCode
                     sInterCoCode = ""
+                    iDeleteDirty = 0
 
                     Me.txtCode.Text = ""
                     Me.txtIntercoDesc.Text = ""
@@ -334,6 +336,7 @@ Public Class M_AdvInterco_StockExclude_Setup
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sInterCoCode = ""
+        iDeleteDirty = 0
         sInterCoCopyCode = ""
         bIsFormLoad = True
 

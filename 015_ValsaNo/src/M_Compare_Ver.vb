@@ -104,6 +104,7 @@ Public Class M_Compare_Ver
     ''' <remarks></remarks>
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        iDeleteDirty = 0
 
         'Clear Form
         pclsMCompareVer.gf_ClearForm(Me)
@@ -216,6 +217,7 @@ Public Class M_Compare_Ver
 
             ' Add new an another row
             sFinCode = ""
+            iDeleteDirty = 0
 
             ' Set Code focus
             txtCode.Focus()

@@ -242,6 +242,7 @@ Public Class M_DCF_Category
         bIsLoadForm = True
 
         sFinCode = ""
+        iDeleteDirty = 0
 
         ' The form is cleared before the new key is initialized, so no values from the previous
         ' record carry over.
@@ -377,6 +378,7 @@ Public Class M_DCF_Category
 
                     pclsMDCFCategory.gf_ClearForm(Me)
                     sFinCode = ""
+                    iDeleteDirty = 0
 
                     chkShowAll.Checked = False
 

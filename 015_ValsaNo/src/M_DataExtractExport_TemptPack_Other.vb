@@ -82,6 +82,7 @@ Public Class M_DataExtractExport_TemptPack_Other
         'Set IsLoadForm to True
         bIsLoadForm = True
         sFinCode = ""
+        iDeleteDirty = 0
         pclsDataExtractExportTemptPack.gf_ClearForm(Me)
         chkShowAll.Checked = False
         pclsDataExtractExportTemptPack.gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, "20000", "200, 220")
@@ -172,6 +173,7 @@ Public Class M_DataExtractExport_TemptPack_Other
                         bIsLoadForm = True
                         pclsDataExtractExportTemptPack.gf_ClearForm(Me)
                         sFinCode = ""
+                        iDeleteDirty = 0
                         chkShowAll.Checked = False
                         chkSelectAll.Checked = False
                         pclsDataExtractExportTemptPack.gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, "20000", "200, 220")

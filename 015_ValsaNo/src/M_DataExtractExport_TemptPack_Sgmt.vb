@@ -93,6 +93,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         bIsLoadForm = True
         sFinCode = ""
+        iDeleteDirty = 0
         pclsDataExtractExportTemptPack.gf_ClearForm(Me)
         chkShowAll.Checked = False
         pclsDataExtractExportTemptPack.gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, _
@@ -164,6 +165,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
                         bIsLoadForm = True
                         .gf_ClearForm(Me)
                         sFinCode = ""
+                        iDeleteDirty = 0
                         chkShowAll.Checked = False
                         chkSelectAll.Checked = False
                         .gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, _

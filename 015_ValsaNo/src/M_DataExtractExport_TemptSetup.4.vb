@@ -52,6 +52,7 @@ Partial Public Class M_DataExtractExport_TemptSetup
         ' dirty, so the flag is cleared and dirty reset only after the reload.
         bIsLoadForm = True
         sFinCode = ""
+        iDeleteDirty = 0
         With pclsDataExtractExportTemptSetup
             .gf_ClearForm(Me)
             .gf_IntializeForm(dgvSummary, cboDataSource, cboPrimary, cboSecondary, cboSegmentType, cboSegment, cboBudgetPlan, cboBudgetJrActual1, cboBudgetJrActual2, cboCFMethod, dgvNTFS)
@@ -135,6 +136,7 @@ Partial Public Class M_DataExtractExport_TemptSetup
                         .gf_ClearForm(Me)
                         .gf_IntializeForm(dgvSummary, cboDataSource, cboPrimary, cboSecondary, cboSegmentType, cboSegment, cboBudgetPlan, cboBudgetJrActual1, cboBudgetJrActual2, cboCFMethod, dgvNTFS)
                         sFinCode = ""
+                        iDeleteDirty = 0
                         clearForm()
                         txtCode.Focus()
 

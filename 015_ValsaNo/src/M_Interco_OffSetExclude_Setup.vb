@@ -134,6 +134,7 @@ Public Class M_Interco_OffSetExclude_Setup
                         bIsFormLoad = False
 
                         sInterCoCode = ""
+                        iDeleteDirty = 0
                         ' While a copy source is set, each Save & New reloads that source's detail
                         ' rows for another copy. The source is cleared by Add, Delete, or
                         ' returning to the first tab.
@@ -188,6 +189,7 @@ Public Class M_Interco_OffSetExclude_Setup
                     ' source code is kept so Save & New can reload it.
                     sInterCoCopyCode = sInterCoCode
                     sInterCoCode = ""
+                    iDeleteDirty = 0
                     txtCode.Text = ""
                     txtIntercoDesc.Text = ""
 
@@ -312,6 +314,7 @@ Public Class M_Interco_OffSetExclude_Setup
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sInterCoCode = ""
+        iDeleteDirty = 0
         sInterCoCopyCode = ""
 
         bIsFormLoad = True

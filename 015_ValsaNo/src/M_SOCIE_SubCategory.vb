@@ -103,6 +103,7 @@ Public Class M_SOCIE_SubCategory
     'Add New
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinSubCategoryCode = ""
+        iDeleteDirty = 0
         pclsSOCIESubCategory.gf_ClearForm(Me)
 
         bIsLoadForm = True
@@ -204,6 +205,7 @@ Public Class M_SOCIE_SubCategory
                         dgvSubCategory.Enabled = False
                         bIsLoadForm = False
                         sFinSubCategoryCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = DralaNorBusiness.clsData.Modified.NotDirty
                         tabInfomation.SelectTab("tabpSummary")
                     End If
@@ -239,6 +241,7 @@ Public Class M_SOCIE_SubCategory
                     dgvSubCategory.Enabled = False
                     bIsLoadForm = False
                     sFinSubCategoryCode = ""
+                    iDeleteDirty = 0
                     txtSubCategoryCode.Focus()
                     mblnDirty = DralaNorBusiness.clsData.Modified.NotDirty
                 End If

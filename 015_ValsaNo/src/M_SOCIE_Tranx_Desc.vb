@@ -159,6 +159,7 @@ Public Class M_SOCIE_Tranx_Desc
         ' An empty sFinCode means no stored record is loaded. Delete, save-and-new and the summary
         ' tab reset it the same way.
         sFinCode = ""
+        iDeleteDirty = 0
         With pclsMSOCIETranxDesc
             .gf_ClearForm(Me)
             .gf_IntializeForm(Me.dgvDetails, True)
@@ -203,6 +204,7 @@ Public Class M_SOCIE_Tranx_Desc
                         .gf_IntializeForm(Me.dgvDetails, True)
                         dgvDetails.Enabled = False
                         sFinCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = clsData.Modified.isNotDirty
                         tabInfomation.SelectTab("tabpSummary")
                     End If
@@ -234,6 +236,7 @@ Public Class M_SOCIE_Tranx_Desc
                         .gf_IntializeForm(Me.dgvDetails, True)
                         dgvDetails.Enabled = False
                         sFinCode = ""
+                        iDeleteDirty = 0
                         txtSubCategoryCode.Focus()
                         mblnDirty = clsData.Modified.isNotDirty
                     End If

@@ -49,6 +49,7 @@ Public Class M_SOPLInvtAdj
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        iDeleteDirty = 0
         pclsMSOPLInvtAdj.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         txtCode.Focus()
@@ -84,6 +85,7 @@ Public Class M_SOPLInvtAdj
                             .gf_ClearForm(Me)
                             .gf_IntializeForm(dgvSummary, cboOpenInv, cboCloseInv)
                             sFinCode = ""
+                            iDeleteDirty = 0
                             mblnDirty = Modified.No
                             tabInfomation.SelectTab("tabpSummary")
                         End If
@@ -113,6 +115,7 @@ Public Class M_SOPLInvtAdj
                         .gf_ClearForm(Me)
                         .gf_IntializeForm(dgvSummary, cboOpenInv, cboCloseInv)
                         sFinCode = ""
+                        iDeleteDirty = 0
                         txtCode.Focus()
                         mblnDirty = Modified.No
                     End If

@@ -78,6 +78,7 @@ Public Class M_SOPLInvtAdj_Grp
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         bIsLoadForm = True
         sFinCode = ""
+        iDeleteDirty = 0
 
         pclsMSOPLInvtAdjGrp.gf_ClearForm(Me)
         chkShowAll.Checked = False
@@ -159,6 +160,7 @@ Public Class M_SOPLInvtAdj_Grp
 
                         pclsMSOPLInvtAdjGrp.gf_ClearForm(Me)
                         Me.sFinCode = ""
+                        Me.iDeleteDirty = 0
                         chkShowAll.Checked = False
                         chkSelectAll.Checked = False
                         pclsMSOPLInvtAdjGrp.gf_IntializeForm(dgvSummary, Me.dgvSetup, sFinCode, Me.chkShowAll)

@@ -56,6 +56,7 @@ Public Class M_XBRL_MainCategory
 #Region "dgvSummary Action"
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        iDeleteDirty = 0
         Call pclsMXBRLMainCategory.gf_ClearForm(Me)
         Call pclsMXBRLMainCategory.gf_IntializeForm(dgvFilter)
         dgvFilter.Enabled = False
@@ -116,6 +117,7 @@ Public Class M_XBRL_MainCategory
                             dgvFilter.Enabled = False
 
                             sFinCode = ""
+                            iDeleteDirty = 0
                             mblnDirty = Modified.Unchanged
                             tabInfomation.SelectTab("tabpSummary")
                         End If
@@ -148,6 +150,7 @@ Public Class M_XBRL_MainCategory
                         Call .gf_IntializeForm(dgvFilter)
                         dgvFilter.Enabled = False
                         sFinCode = ""
+                        iDeleteDirty = 0
 
                         'Default control
                         txtMainCategoryCode.Focus()

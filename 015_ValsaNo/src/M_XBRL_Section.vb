@@ -98,6 +98,7 @@ Public Class M_XBRL_Section
 #Region "Control Event Procedures"
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        iDeleteDirty = Modified.No
         With pclsMXBRLSection
             'Clearing of form's controls
             .gf_ClearForm(Me)
@@ -159,6 +160,7 @@ Public Class M_XBRL_Section
 
                             dgvFilter.Enabled = False
                             sFinCode = ""
+                            iDeleteDirty = Modified.No
                             ' Set Not modified, because no change has been made yet
                             mblnDirty = Modified.No
                             tabInfomation.SelectTab("tabpSummary")
@@ -198,6 +200,7 @@ Public Class M_XBRL_Section
 
                         dgvFilter.Enabled = False
                         sFinCode = ""
+                        iDeleteDirty = Modified.No
                         txtSectionCode.Focus()
                         ' Set Not modified, because no change has been made yet
                         mblnDirty = Modified.No

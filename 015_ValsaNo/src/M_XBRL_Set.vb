@@ -60,6 +60,7 @@ Public Class M_XBRL_Set
         ' sFinCode holds the key of the record shown in the details tab. It is empty after Add,
         ' Delete, Save-and-New, or after saving before navigating.
         sFinCode = ""
+        iDeleteDirty = 0
         With pclsMXBRLSet
             Call .gf_ClearForm(Me)
             Call .gf_IntializeForm(dgvSummary, cboCurrency, cboMethodBS, cboMethodPL)
@@ -112,6 +113,7 @@ Public Class M_XBRL_Set
                     Call .gf_ClearForm(Me)
                     Call .gf_IntializeForm(dgvSummary, cboCurrency, cboMethodBS, cboMethodPL)
                     sFinCode = ""
+                    iDeleteDirty = 0
                     txtCode.Focus()
                     mblnDirty = Modified.No
                 End If

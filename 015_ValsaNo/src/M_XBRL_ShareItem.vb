@@ -60,6 +60,7 @@ Public Class M_XBRL_ShareItem
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         ' Empty code, so the next save creates a record instead of updating one.
         sFinCode = ""
+        iDeleteDirty = 0
         With pclsMXBRLShareItem
             .gf_ClearForm(Me)
         End With
@@ -106,6 +107,7 @@ Public Class M_XBRL_ShareItem
                 .gf_IntializeForm(dgvSummary, cboXBRLSet)
                 gs_ClearForm()
                 sFinCode = ""
+                iDeleteDirty = 0
                 Me.cboXBRLSet.Focus()
                 mblnDirty = Modified.No
             End If

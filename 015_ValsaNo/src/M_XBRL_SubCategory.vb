@@ -95,6 +95,7 @@ Public Class M_XBRL_SubCategory
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         ' An empty sFinCode means no record from the summary is loaded in the details tab.
         sFinCode = ""
+        iDeleteDirty = 0
         pclsMXBRLSubCategory.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         gs_ClearForm()
@@ -154,6 +155,7 @@ Public Class M_XBRL_SubCategory
                     gs_ClearForm()
 
                     sFinCode = ""
+                    iDeleteDirty = 0
                     txtCode.Focus()
                     mblnDirty = Modified.No
                 End If

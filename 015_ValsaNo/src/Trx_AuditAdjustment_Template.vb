@@ -237,6 +237,7 @@ Public Class Trx_AuditAdjustment_Template
     Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
 
         sFinJournalTemplateCode = ""
+        intDeleteDirty = 0
         sUseRecuringFinTemplateCode = ""
         With pclsAuditAdjustmentTemplate
 

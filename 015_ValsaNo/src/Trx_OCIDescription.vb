@@ -38,6 +38,7 @@ Public Class Trx_OCIDescription
 #Region "Add New Item"
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinOtherDescriptionCode = ""
+        DeleteDirty = 0
         pclsOtherCategory.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         txtCode.Focus()
@@ -93,6 +94,7 @@ Public Class Trx_OCIDescription
                     .gf_IntializeForm(dgvSummary, cboSubCategory)
                     .gf_ClearForm(Me)
                     sFinOtherDescriptionCode = ""
+                    DeleteDirty = 0
                     txtCode.Focus()
                     mblnDirty = clsData.Modified.No
                 End If

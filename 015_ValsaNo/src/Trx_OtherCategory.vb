@@ -59,6 +59,7 @@ Public Class Trx_OtherCategory
         'Call when new record is selected
         'Initialized Variables
         sFinOtherCategoryCode = ""
+        DeleteDirty = 0
         pclsOtherCategory.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         txtCode.Focus()
@@ -144,6 +145,7 @@ Public Class Trx_OtherCategory
                     .gf_IntializeForm(Me.dgvSummary, Me.cboType)
                     .gf_ClearForm(Me)
                     sFinOtherCategoryCode = ""
+                    DeleteDirty = 0
                     txtCode.Focus()
                     mblnDirty = clsData.Modified.No 'Reset Form Dirty Flag after saving record
                 End If

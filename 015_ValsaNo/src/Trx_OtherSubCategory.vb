@@ -70,6 +70,7 @@ Public Class Trx_OtherSubCategory
 #Region " Summary Grid "
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         Me.sFinOtherSubCategoryCode = ""
+        Me.DeleteDirty = 0
         Call pclsOtherSubCategory.gf_ClearForm(Me)
         Me.tabInfomation.SelectTab("tabpDetails")
 
@@ -173,6 +174,7 @@ Public Class Trx_OtherSubCategory
                     Call pclsOtherSubCategory.gf_IntializeForm(Me.dgvSummary, Me.dgvSubCategory, cboMainCategory)
                     Call Me.pclsOtherSubCategory.gf_ClearForm(Me)
                     Me.sFinOtherSubCategoryCode = ""
+                    Me.DeleteDirty = 0
                     Me.txtCode.Focus()
                     Me.mblnDirty = clsData.Modified.match
                 End If

@@ -274,6 +274,7 @@ Partial Public Class Trx_SOCIEEntry
     Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
         ' An empty sFinCode marks the screen as a new entry rather than an existing record.
         sFinCode = ""
+        iDeleteDirty = 0
         bIsLoadForm = True
         With pclsTrxSOCIEEntry
             .gf_ClearForm(Me)

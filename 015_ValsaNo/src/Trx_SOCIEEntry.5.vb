@@ -118,6 +118,7 @@ Partial Public Class Trx_SOCIEEntry
 
                         tabInfomation.SelectTab("tabpDetails")
                         sFinCode = ""
+                        iDeleteDirty = 0
                         ClearForm()
                         bIsLoadForm = False
                         cboPeriod.Focus()

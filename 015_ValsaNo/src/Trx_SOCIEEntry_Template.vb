@@ -634,6 +634,7 @@ Public Class Trx_SOCIEEntry_Template
 #Region "dgvSummary"
     Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
         sFinTemplateCode = ""
+        iDeleteDirty = 0
         sUseRecuringFinTemplateCode = ""
         ' The reset runs with bIsLoadForm set so clearing and rebinding do not trigger grid
         ' cascades.
