@@ -716,9 +716,13 @@ Public Class Trx_CashFlow_Template
             ' Row 0 is the first row, so there is nothing above it. iCurRow moves only after the
             ' record has been retrieved.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinTemplateCode
                 sFinTemplateCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_CashFlow_Template_Code").Value
                 Me.sUseRecuringFinTemplateCode = ""
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 Me.mblnDirty = Modified.No
                 iCurRow = iCurRow - 1
                 Me.tabCashFlow.SelectTab("tabpCashFlowMovement")
@@ -731,9 +735,13 @@ Public Class Trx_CashFlow_Template
         Try
             ' The last valid index is Rows.Count - 1.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
+                Dim sPrevCode As String = sFinTemplateCode
                 sFinTemplateCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_CashFlow_Template_Code").Value
                 Me.sUseRecuringFinTemplateCode = ""
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 Me.mblnDirty = Modified.No
                 iCurRow = iCurRow + 1
                 Me.tabCashFlow.SelectTab("tabpCashFlowMovement")

@@ -474,10 +474,15 @@ Public Class Trx_JournalEntry_Template
     Private Sub NavigateUp()
         Try
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_Journal_Template_Code").Value
                 sUseRecuringFinTemplateCode = ""
                 bIsLoadForm = True
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    bIsLoadForm = False
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 bIsLoadForm = False
 
                 intDeleteDirty = 1
@@ -485,7 +490,7 @@ Public Class Trx_JournalEntry_Template
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -493,10 +498,15 @@ Public Class Trx_JournalEntry_Template
         Try
             ' With 10 rows, index 9 is the last, so Down does nothing there.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_Journal_Template_Code").Value
                 sUseRecuringFinTemplateCode = ""
                 bIsLoadForm = True
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    bIsLoadForm = False
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 bIsLoadForm = False
 
                 intDeleteDirty = 1
@@ -504,7 +514,7 @@ Public Class Trx_JournalEntry_Template
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

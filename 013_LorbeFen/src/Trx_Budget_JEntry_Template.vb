@@ -363,10 +363,15 @@ Public Class Trx_Budget_JEntry_Template
             ' iCurRow indexes rows of the summary grid as currently shown. At the first row
             ' nothing happens.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = CType(Me.dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_Budget_Journal_Template_Code").Value, String)
                 sUseRecuringFinTemplateCode = ""
                 bIsLoadForm = True
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    bIsLoadForm = False
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 bIsLoadForm = False
                 intDeleteDirty = 1
                 mblnDirty = Modified.No
@@ -381,10 +386,15 @@ Public Class Trx_Budget_JEntry_Template
             ' At the last row nothing happens.
             If iCurRow < Me.dgvSummary.dgvData.Rows.Count - 1 Then
 
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = CType(Me.dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_Budget_Journal_Template_Code").Value, String)
                 sUseRecuringFinTemplateCode = ""
                 bIsLoadForm = True
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    bIsLoadForm = False
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 bIsLoadForm = False
                 intDeleteDirty = 1
                 mblnDirty = Modified.No

@@ -441,9 +441,13 @@ Public Class Trx_AuditAdjustment_Template
             ' iCurRow is the summary row last loaded. It only moves within 0 to RowCount - 1, so
             ' the first row does not move up.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_AuditAdjTemplateCode").Value
                 sUseRecuringFinTemplateCode = ""
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = False
                 iCurRow = iCurRow - 1
             End If
@@ -456,9 +460,13 @@ Public Class Trx_AuditAdjustment_Template
         Try
             ' The last summary row does not move down.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_AuditAdjTemplateCode").Value
                 sUseRecuringFinTemplateCode = ""
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = False
                 iCurRow = iCurRow + 1
             End If

@@ -523,8 +523,12 @@ Public Class Trx_OtherComprehensiveIcomeTemplate
             ' At the first row nothing happens. iCurRow moves only after the retrieve call, and
             ' any exception leaves it unchanged.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = CStr(dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value)
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 'dirty
                 mblnDirty = clsData.Modified.No
                 iCurRow = iCurRow - 1
@@ -539,8 +543,12 @@ Public Class Trx_OtherComprehensiveIcomeTemplate
         Try
             ' At the last summary row nothing happens.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = CStr(dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value)
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 'dirty
                 mblnDirty = clsData.Modified.No
                 iCurRow = iCurRow + 1

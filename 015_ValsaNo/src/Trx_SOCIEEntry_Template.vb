@@ -915,9 +915,13 @@ Public Class Trx_SOCIEEntry_Template
         Try
             ' Stops at the first row; iCurRow changes only after the record has been loaded.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinTemplateCode
                 sFinTemplateCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_SOCIE_Template_Code").Value
                 sUseRecuringFinTemplateCode = ""
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = clsData.Modified.NoForm
                 iCurRow = iCurRow - 1
                 tabSOCIE.SelectTab("tabpOCITranx")
@@ -931,9 +935,13 @@ Public Class Trx_SOCIEEntry_Template
         Try
             ' Stops at the last row of the summary grid.
             If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then
+                Dim sPrevCode As String = sFinTemplateCode
                 sFinTemplateCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_SOCIE_Template_Code").Value
                 sUseRecuringFinTemplateCode = ""
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = clsData.Modified.NoForm
                 iCurRow = iCurRow + 1
                 tabSOCIE.SelectTab("tabpOCITranx")
