@@ -754,12 +754,12 @@ Public Class Trx_NTFSV2_Journal_Entry
             With pclsNTFSV2JournalEntry
                 If .gf_RetrieveRecord(sFinCode, cboGroup, cboEntity, lblPeriod, cboPeriod, txtRemarks, txtJournalNo, dgvDetails) Then
                     ' Totals are recomputed only when the record was retrieved. Errors here are
-                    ' swallowed, which leaves the form as it was.
+                    ' reported, which leaves the form as it was.
                     .gf_TotalDebitCredit(dgvDetails, txtTotal)
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

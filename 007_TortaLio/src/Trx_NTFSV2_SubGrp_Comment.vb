@@ -505,7 +505,7 @@ Public Class Trx_NTFSV2_SubGrp_Comment
         Try
             pclsTrxNTFSV2SubGrpComment.gf_RetrieveRecord(sFinCode, cboGroup, cboPeriod, cboTemplate, txtCommentOne, txtCommentTwo)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -454,7 +454,7 @@ Public Class Trx_AdditionalSegmentation
 
     ''' <summary>
     ''' iCurRow indexes the summary grid rows. At the first row nothing happens. iCurRow changes
-    ''' only after the load, and exceptions are swallowed.
+    ''' only after the load, and a failed load is reported by RetrieveFormData.
     ''' </summary>
     Private Sub NavigateUp()
         Dim sPrevCode As String = sFinCode
@@ -591,7 +591,7 @@ Public Class Trx_AdditionalSegmentation
     End Sub
     ''' <summary>
     ''' Loads the record named by sFinCode and recomputes totals and balance. Exceptions are
-    ''' swallowed and a failed load is recorded in bRetrieveFailed.
+    ''' reported and a failed load is recorded in bRetrieveFailed.
     ''' </summary>
     Private Sub RetrieveFormData()
         bRetrieveFailed = True
@@ -605,7 +605,7 @@ Public Class Trx_AdditionalSegmentation
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

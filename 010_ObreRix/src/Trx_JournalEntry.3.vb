@@ -138,6 +138,7 @@ Partial Public Class Trx_JournalEntry
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

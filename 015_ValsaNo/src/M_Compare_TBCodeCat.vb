@@ -440,6 +440,7 @@ Public Class M_Compare_TBCodeCat
                 dgvDetail.Enabled = True
             End If
         Catch AS_Err As Exception
+            gclsError.gf_ErrorHandler(AS_Err)
         End Try
     End Sub
 

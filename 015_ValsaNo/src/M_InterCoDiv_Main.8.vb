@@ -105,7 +105,7 @@ Partial Public Class M_InterCoDiv_Main
             blnLoadForm = False
             txtCode.Focus()
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub ClearForm()

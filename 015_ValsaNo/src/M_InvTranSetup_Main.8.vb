@@ -6,7 +6,7 @@ Imports DrateTix
 Partial Public Class M_InvTranSetup_Main
     Inherits bsForm
     ''' <summary>
-    ''' Loads a saved record into the form. Any exception is ignored, and the form keeps whatever
+    ''' Loads a saved record into the form. Any exception is reported, and the form keeps whatever
     ''' was filled before it.
     ''' </summary>
     Private Sub RetrieveFormData()
@@ -69,6 +69,7 @@ Partial Public Class M_InvTranSetup_Main
             ' Runs even when the retrieve returned False.
             btnRefreshTaxRate.Visible = True 'Make sure refresh button is visible
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

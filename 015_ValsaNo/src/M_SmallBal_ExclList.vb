@@ -539,7 +539,7 @@ Public Class M_SmallBal_ExclList
     End Sub
 
     ''' <summary>
-    ''' Exceptions are swallowed, so a failed retrieve leaves whatever the controls held before.
+    ''' Exceptions are reported, so a failed retrieve leaves whatever the controls held before.
     ''' </summary>
     Private Sub RetrieveFormData()
         Try
@@ -550,6 +550,7 @@ Public Class M_SmallBal_ExclList
                 tabExclList.SelectTab("TabUserDefine")
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

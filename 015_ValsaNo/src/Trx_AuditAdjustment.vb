@@ -625,6 +625,7 @@ Partial Public Class Trx_AuditAdjustment
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region

@@ -581,7 +581,7 @@ Public Class Trx_CF_SubGroupAcqDisp
                 pnlDetailBottom.Visible = True
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

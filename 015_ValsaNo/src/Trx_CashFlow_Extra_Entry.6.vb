@@ -211,6 +211,7 @@ Partial Public Class Trx_CashFlow_Extra_Entry
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     ''' <summary>

@@ -792,6 +792,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub btnRate_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRate.Click

@@ -86,6 +86,7 @@ Partial Public Class Trx_Compare_Tool
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

@@ -338,7 +338,7 @@ Partial Public Class Trx_Edit_COAMapping
                             iL4DGVSelectRowIndex, tabEditCOA)
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

@@ -399,7 +399,7 @@ Public Class Trx_EffectiveCOA
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 End Class

@@ -654,7 +654,7 @@ Public Class Trx_Interco_Offset_Entry
                 .gf_RetrieveRecord(sFinCode, cboEntity, lblPeriod, cboPeriod, cboImmediateHolding, numAddAvrRate, numAddAvrCode, numAddAvrDesc, numClosingRate, numClosingCode, numClosingDesc, dgvOffset)
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

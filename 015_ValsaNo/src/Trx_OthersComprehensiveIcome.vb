@@ -438,7 +438,7 @@ Public Class Trx_OthersComprehensiveIcome
 
         Try
             With pclsOthersComprehensiveIncome
-                ' Totals are recomputed only when the record loads. Exceptions are swallowed and
+                ' Totals are recomputed only when the record loads. Exceptions are reported and
                 ' the form is left as it was.
                 blnRetCode = .gf_RetrieveRecord(sFinCode, dgvSummary, dgvDetails, cboPercentageOfShareholding, _
                                                 cboEntity, cboInvestingCo, txtRemarks, txtOCINo, cboPeriod, lblPeriod, txtAggregate, _
@@ -449,6 +449,7 @@ Public Class Trx_OthersComprehensiveIcome
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -637,7 +637,7 @@ Public Class Trx_RJE_SpecifyBal_Entry
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

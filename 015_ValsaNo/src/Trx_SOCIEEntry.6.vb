@@ -251,7 +251,7 @@ Partial Public Class Trx_SOCIEEntry
     Public Sub RetrieveFormData()
         Try
             ' The progress display runs on a background thread. It is stopped by deactivating
-            ' SplashFrom.LoadingCircle1 at the end of the success path.
+            ' SplashFrom.LoadingCircle1 at the end of the success path and in the Catch.
             Dim thread As System.Threading.Thread = Nothing
             thread = New System.Threading.Thread(AddressOf BackgroundProcessBar)
             thread.Priority = Threading.ThreadPriority.Highest
@@ -328,6 +328,8 @@ Partial Public Class Trx_SOCIEEntry
             SplashFrom.LoadingCircle1.Active = False
             System.Windows.Forms.Application.DoEvents()
         Catch ex As Exception
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
             bIsLoadForm = False
 
         End Try

@@ -665,13 +665,14 @@ Public Class Trx_SOPLInvtAdj
     Private Sub RetrieveFormData()
         Try
             With pclsTrxSOPLInvtAdj
-                ' Totals are computed only when the record was found. Errors are swallowed,
+                ' Totals are computed only when the record was found. Errors are reported,
                 ' leaving whatever was already loaded.
                 If .gf_RetrieveRecord(sFinCode, dgvDetails, cboEntity, cboInvestingCo, dtpDate, txtRemarks, txtJournalNo, dgvSummary, cboPeriod, txtAggregate, cboAggregate, chkIsGroup) = True Then
                     pclsJournal.gf_TotalDebitCredit(dgvDetails, txtTotalDebit, txtTotalCredit, txtDiff)
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
