@@ -86,7 +86,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         With dgvTranx
             If blnLoadForm = False Then
                 If e.ColumnIndex = .Columns("SalesAmt").Index Or e.ColumnIndex = .Columns("COSAmt").Index Or e.ColumnIndex = .Columns("AdjAmt").Index Then
-                    If .SelectedCells.Item(0).Value <> "" Then
+                    If Convert.ToString(.SelectedCells.Item(0).Value) <> "" Then
                         ' bCellIsChange is one flag shared by all four grids. A blank value does
                         ' not set it, so clearing an amount marks the form dirty but does not
                         ' trigger a recompute by itself.
@@ -144,7 +144,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         With dgvSales
             If blnLoadForm = False Then
                 If e.ColumnIndex = .Columns("EstProjectValueAdj").Index Or e.ColumnIndex = .Columns("AccProjectSalesAdj").Index Or e.ColumnIndex = .Columns("RecognisedAmt").Index Then
-                    If .SelectedCells.Item(0).Value <> "" Then
+                    If Convert.ToString(.SelectedCells.Item(0).Value) <> "" Then
                         bCellIsChange = True
                     End If
                 End If
@@ -199,7 +199,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         With dgvCost
             If blnLoadForm = False Then
                 If e.ColumnIndex = .Columns("EstProjectCostAdj").Index Or e.ColumnIndex = .Columns("AccCostAdj").Index Or e.ColumnIndex = .Columns("CostIncurred").Index Then
-                    If .SelectedCells.Item(0).Value <> "" Then
+                    If Convert.ToString(.SelectedCells.Item(0).Value) <> "" Then
                         bCellIsChange = True
                     End If
                 End If
@@ -252,7 +252,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         With dgvDTA
             If blnLoadForm = False Then
                 If e.ColumnIndex = .Columns("DTAAdj").Index Then
-                    If .SelectedCells.Item(0).Value <> "" Then
+                    If Convert.ToString(.SelectedCells.Item(0).Value) <> "" Then
                         bCellIsChange = True
                     End If
                 End If
