@@ -197,6 +197,7 @@ Public Class M_GroupProfile
                             mblnDirty = 0
                         End If
                     End If
+                    frmPasswordVerification.Dispose()
                 End If
             End If
         End With
