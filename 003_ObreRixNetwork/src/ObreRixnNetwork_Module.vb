@@ -591,11 +591,13 @@ Public Class clsConnection
                     If bExists Then
 
                         objFileStream = New FileStream(strFilePathBuilder, FileMode.Open)
-                        'Read xml into dataset
-                        ds.ReadXml(objFileStream)
+                        Using objFileStream
+                            'Read xml into dataset
+                            ds.ReadXml(objFileStream)
 
-                        'Close file stream
-                        objFileStream.Close()
+                            'Close file stream
+                            objFileStream.Close()
+                        End Using
 
                         dt = ds.Tables(ds.Tables.IndexOf("FMerge_Instance"))
 

@@ -1340,8 +1340,10 @@ Public MustInherit Class clsData
             lSaveFormDefaultValueDS = New DataSet
             Dim fs As FileStream = New FileStream(sLocalXMLFile, FileMode.Open)
 
-            lSaveFormDefaultValueDS.ReadXml(fs)
-            fs.Close()
+            Using fs
+                lSaveFormDefaultValueDS.ReadXml(fs)
+                fs.Close()
+            End Using
 
             Dim dt As New DataTable
             With SaveFormDefaultValueDS
@@ -1396,8 +1398,10 @@ Public MustInherit Class clsData
             ' add the FormName, Environment or VBProject columns, so the file should have been
             ' through gf_CreateLocalSaveFormDefaultValue first.
             Dim fs As FileStream = New FileStream(sLocalXMLFile, FileMode.Open)
-            lSaveFormDefaultValueDS.ReadXml(fs)
-            fs.Close()
+            Using fs
+                lSaveFormDefaultValueDS.ReadXml(fs)
+                fs.Close()
+            End Using
 
         Catch ex As Exception
             gf_LoadLocalSaveFormDS = False
