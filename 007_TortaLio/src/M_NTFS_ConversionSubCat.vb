@@ -819,7 +819,7 @@ Public Class M_NTFS_ConversionSubCat
                 pclsMNTFSConversionSubCat.gf_IntializeForm(Me.dgvSummary, Me.cboNTFSConversion, Me.cboMainCategory)
                 pclsMNTFSConversionSubCat = Nothing
                 Me.iDeleteDirty = 0
-                Me.mblnDirty = clsData.Modified.Yes
+                Me.mblnDirty = clsData.Modified.No
 
             End If
         End If

@@ -238,9 +238,8 @@ Public Class M_AdditionalSegmentDescription
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsMAdditionalSegmentDescription.gf_ClearForm(Me)
+                mblnDirty = 0
             End If
-            mblnDirty = 1
-
         End If
     End Sub
 

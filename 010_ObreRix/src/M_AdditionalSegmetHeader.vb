@@ -221,8 +221,8 @@ Public Class M_AdditionalSegmetHeader
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsMAdditionalSegmetHeader.gf_ClearForm(Me)
+                mblnDirty = Modified.No
             End If
-            mblnDirty = Modified.Yes
         End If
     End Sub
 

@@ -615,8 +615,8 @@ Public Class M_COA_LevelFour
                     tlbBsForm_ToolBarbtnSaveNNew_Click()
                 Case Else
                     pclsCOA_LevelFour.gf_ClearForm(Me)
+                    mblnDirty = Modified.No
             End Select
-            mblnDirty = Modified.Yes
         End If
     End Sub
 

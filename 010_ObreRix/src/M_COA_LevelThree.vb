@@ -407,9 +407,8 @@ Public Class M_COA_LevelThree
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsCOALevelThree.gf_ClearForm(Me)
+                mblnDirty = 0
             End If
-            mblnDirty = 1
-
         End If
 
     End Sub

@@ -279,8 +279,8 @@ Public Class M_COA_LevelTwo
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 Me.pclsCOALevelTwo.gf_ClearForm(Me)
+                mblnDirty = clsData.Modified.NOTDIRTY
             End If
-            mblnDirty = clsData.Modified.DIRTY
             Exit Sub
         End If
     End Sub

@@ -43,9 +43,9 @@ Partial Public Class M_Entity
                 pclsEntity.gf_ClearForm(Me)
                 pclsEntity.gf_IntializeForm(Me.dgvSummary, Me.cbogroup, Me.cboEntityType, Me.cboInvestingCompanyName, Me.dgvRegion, Me.dgvCountry, Me.dgvBusinessType, Me.cboDefaultCustLoc, Me.cboDefaultCustAssets, Me.cboDefaultBusiness, Me.txtShortName, Me.txtGroupShortName, Me.cboCurrency, Me.cboAssoSOPF, Me.cboSOPLAsso)
                 ClearForm()
+                mblnDirty = clsData.Modified.No
 
             End If
-            mblnDirty = FMergeBusiness.clsData.Modified.Yes
             ' The same flag both checks and shows the lock boxes, so hidden lock boxes are always
             ' unchecked.
             chkLockUnselectVisibility(False)

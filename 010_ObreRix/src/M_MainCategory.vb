@@ -230,8 +230,8 @@ Public Class M_MainCategory
             Call tlbBsForm_ToolBarbtnSaveNNew_Click()
         Else
             Call pclsMainCategory.gf_ClearForm(Me)
+            mblnDirty = FMergeBusiness.clsData.Modified.NotModify
         End If
-        mblnDirty = FMergeBusiness.clsData.Modified.Modify
     End Sub
 
 End Class

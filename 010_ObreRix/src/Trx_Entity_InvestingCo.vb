@@ -132,13 +132,12 @@ Public Class Trx_Entity_InvestingCo
         If ClickTime = 1 Then
             Exit Sub
         End If
-        ' Only prompt when focus has moved to the tab control itself. mblnDirty is set to "1"
-        ' whatever the answer is.
+        ' Only prompt when focus has moved to the tab control itself. mblnDirty is left as Save
+        ' and New set it, or as it was when the answer is No.
         If tabInfomation.Focused Then
             If clsData.gf_CloseForm(Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 Call tlbBsForm_ToolBarbtnSaveNNew_Click()
             End If
-            Me.mblnDirty = "1"
         End If
     End Sub
 

@@ -275,8 +275,8 @@ Partial Public Class Trx_Interco
                 chkLockUnselect.Checked = True
                 bIsFormLoad = False
                 bExitLoad = False
+                mblnDirty = clsData.Modified.NO
             End If
-            mblnDirty = clsData.Modified.YES
         End If
     End Sub
 

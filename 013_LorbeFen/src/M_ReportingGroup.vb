@@ -198,8 +198,8 @@ Public Class M_ReportingGroup
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 ClearForm()
+                mblnDirty = False
             End If
-            mblnDirty = True
         End If
     End Sub
 

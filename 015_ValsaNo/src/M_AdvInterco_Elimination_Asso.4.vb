@@ -250,8 +250,8 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                 chkInvLockUnselect.Checked = True
                 bIsFormLoad = False
                 bExitLoad = False
+                mblnDirty = 0
             End If
-            mblnDirty = 1
         End If
     End Sub
 

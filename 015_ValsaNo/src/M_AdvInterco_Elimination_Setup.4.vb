@@ -351,9 +351,8 @@ Out:
                 chkInvLockUnselect.Checked = True
                 bIsFormLoad = False
                 bExitLoad = False
+                mblnDirty = Modified.UnChange
             End If
-            ' Set after either branch, whether the user saved or discarded.
-            mblnDirty = Modified.Changed
         End If
     End Sub
     Private Sub TabEntityCOASelection_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabEntityCOASelection.Click

@@ -249,9 +249,8 @@ Public Class M_AdvInterco_StockExclude_Setup
                 ClearForm()
 
                 bIsFormLoad = False
+                mblnDirty = Modified.UnModify
             End If
-            ' The form is marked modified after the prompt, whichever answer is given.
-            mblnDirty = Modified.Modify
         End If
     End Sub
 

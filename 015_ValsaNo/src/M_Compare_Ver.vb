@@ -447,8 +447,8 @@ Public Class M_Compare_Ver
 
             ' Load Grid
             pclsMCompareVer.gf_IntializeForm(Me.dgvSummary)
+            mblnDirty = clsData.Modified.No
         End If
-        mblnDirty = clsData.Modified.Yes
 
     End Sub
 

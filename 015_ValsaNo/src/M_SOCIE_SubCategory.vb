@@ -426,7 +426,7 @@ Public Class M_SOCIE_SubCategory
                     bIsLoadForm = False
 
                     iDeleteDirty = 0
-                    mblnDirty = DralaNorBusiness.clsData.Modified.Dirty
+                    mblnDirty = DralaNorBusiness.clsData.Modified.NotDirty
                 End With
             End If
         End If

@@ -382,7 +382,7 @@ Public Class M_SOCIE_Tranx_Desc
                     iDeleteDirty = 0
                 End With
                 'appear in summary-tab
-                mblnDirty = clsData.Modified.isDirty
+                mblnDirty = clsData.Modified.isNotDirty
             End If
         End If
     End Sub

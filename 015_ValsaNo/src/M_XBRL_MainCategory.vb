@@ -311,7 +311,7 @@ Public Class M_XBRL_MainCategory
                 End With
 
                 iDeleteDirty = 0
-                mblnDirty = Modified.Changed
+                mblnDirty = Modified.Unchanged
             End If
         End If
     End Sub

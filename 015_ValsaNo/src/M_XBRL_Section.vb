@@ -366,7 +366,7 @@ Public Class M_XBRL_Section
 
                     dgvFilter.Enabled = False
                     iDeleteDirty = Modified.No
-                    mblnDirty = Modified.Yes
+                    mblnDirty = Modified.No
                 End With
             End If
         End If

@@ -260,7 +260,7 @@ Public Class M_XBRL_ShareItem
                 .gf_IntializeForm(dgvSummary, cboXBRLSet)
             End With
             gs_ClearForm()
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.Yes
     End Sub
 End Class

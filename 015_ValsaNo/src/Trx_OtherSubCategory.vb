@@ -348,8 +348,8 @@ Public Class Trx_OtherSubCategory
             Else
                 Call pclsOtherSubCategory.gf_ClearForm(Me)
                 Call pclsOtherSubCategory.gf_IntializeForm(Me.dgvSummary, Me.dgvSubCategory, cboMainCategory)
+                Me.mblnDirty = clsData.Modified.match
             End If
-            Me.mblnDirty = clsData.Modified.nomatch
         End If
     End Sub
 End Class

@@ -184,10 +184,9 @@ Public Class M_Dictionary
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Case Else
                 clearForm()
+                mblnDirty = Modified.No
 
         End Select
-
-        mblnDirty = Modified.Yes
 
     End Sub
 
