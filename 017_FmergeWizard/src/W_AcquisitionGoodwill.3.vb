@@ -46,12 +46,12 @@ Partial Public Class W_AcquisitionGoodwill
                     dgAcquisitionII.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = curCurrencyValue.ToString("N0")
                 End If
             End If
-            pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
-            pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, e.ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, e.ColumnIndex, True)
             ' Outside piecemeal mode every row uses the single acquisition rate, so column 4 of
             ' the edited row is overwritten. Piecemeal rows keep whatever rate they already hold.
             If Me.Text.ToLower().Contains("piecemeal") = False Then
-                dgAcquisitionII(4, dgAcquisitionII.SelectedCells(0).RowIndex).Value = IsDBNumberNull(numAcqRate.Text)
+                dgAcquisitionII(4, e.RowIndex).Value = IsDBNumberNull(numAcqRate.Text)
             End If
             ' Recalculates the grid after the row's values and rate are settled, so it must stay
             ' last.

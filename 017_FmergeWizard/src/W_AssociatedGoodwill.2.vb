@@ -166,8 +166,8 @@ Partial Public Class W_AssociatedGoodwill
             ' The cell's error is cleared first. Account description and type are then refreshed
             ' before the grid is recalculated, so the calculation sees the updated account data.
             dgAcquisitionII.SelectedCells(0).ErrorText = ""
-            pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
-            pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, e.ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, e.ColumnIndex, True)
             pclsWPiecemealAcquisitionGoodwill.gf_CalculateDataGrid(dgAcquisitionII)
         End If
     End Sub

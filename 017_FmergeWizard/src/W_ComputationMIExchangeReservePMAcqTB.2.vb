@@ -185,17 +185,17 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
         End Try
     End Sub
     Private Sub dgAcquisitionII_CellEndEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgAcquisitionII.CellEndEdit
-        ' The work uses the first selected cell, not the cell in e. The account description and
+        ' The work uses the cell in e, whatever the selection. The account description and
         ' type are filled first, and the grid is recalculated last.
         If dgAcquisitionII.SelectedCells.Count > 0 Then
             dgAcquisitionII.SelectedCells(0).ErrorText = ""
 
             pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, _
-            dgAcquisitionII.SelectedCells(0).ColumnIndex, _
+            e.ColumnIndex, _
             True)
 
             pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, _
-            dgAcquisitionII.SelectedCells(0).ColumnIndex, _
+            e.ColumnIndex, _
             True)
 
             pclsWPiecemealAcquisitionGoodwill.gf_CalculateDataGrid(dgAcquisitionII)
@@ -233,10 +233,10 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
             dgTrialBalance.SelectedCells(0).ErrorText = ""
 
             pclsJournal.gf_GetChartOfAccDesc(dgTrialBalance, _
-            dgTrialBalance.SelectedCells(0).ColumnIndex, _
+            e.ColumnIndex, _
             True)
             pclsJournal.gf_GetChartOfAccType(dgTrialBalance, _
-        dgTrialBalance.SelectedCells(0).ColumnIndex, _
+        e.ColumnIndex, _
             True)
             pclsWPiecemealAcquisitionGoodwill.gf_CalculateDataGrid(dgTrialBalance)
         End If

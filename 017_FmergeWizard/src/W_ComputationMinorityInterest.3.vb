@@ -95,12 +95,12 @@ Partial Public Class W_ComputationMinorityInterest
                 End If
             End If
 
-            pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
-            pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, e.ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, e.ColumnIndex, True)
 
-            ' The row of the selected cell gets the current acquisition rate in column 4 before
+            ' The edited row gets the current acquisition rate in column 4 before
             ' the grid is recalculated.
-            dgAcquisitionII.Item(4, dgAcquisitionII.SelectedCells(0).RowIndex).Value = clsExtended.IsDBNumberNull(numAcqRate.Text)
+            dgAcquisitionII.Item(4, e.RowIndex).Value = clsExtended.IsDBNumberNull(numAcqRate.Text)
 
             pclsWPiecemealAcquisitionGoodwill.gf_CalculateDataGrid(dgAcquisitionII)
         End If

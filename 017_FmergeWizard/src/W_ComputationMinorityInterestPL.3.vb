@@ -99,8 +99,8 @@ Partial Public Class W_ComputationMinorityInterestPL
     Private Sub dgAcquisitionII_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgAcquisitionII.CellEndEdit
         If dgAcquisitionII.SelectedCells.Count > 0 Then
             dgAcquisitionII.SelectedCells(0).ErrorText = ""
-            Call pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
-            Call pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
+            Call pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, e.ColumnIndex, True)
+            Call pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, e.ColumnIndex, True)
 
             Call pclsWPiecemealAcquisitionGoodwill.gf_CalculateDataGrid(dgAcquisitionII)
         End If
@@ -136,8 +136,8 @@ Partial Public Class W_ComputationMinorityInterestPL
 
         If dgTrialBalance.SelectedCells.Count > 0 Then
             dgTrialBalance.SelectedCells(0).ErrorText = ""
-            Call pclsJournal.gf_GetChartOfAccDesc(dgTrialBalance, dgTrialBalance.SelectedCells(0).ColumnIndex, True)
-            Call pclsJournal.gf_GetChartOfAccType(dgTrialBalance, dgTrialBalance.SelectedCells(0).ColumnIndex, True)
+            Call pclsJournal.gf_GetChartOfAccDesc(dgTrialBalance, e.ColumnIndex, True)
+            Call pclsJournal.gf_GetChartOfAccType(dgTrialBalance, e.ColumnIndex, True)
 
             Call pclsWPiecemealAcquisitionGoodwill.gf_CalculateDataGrid(dgTrialBalance)
         End If

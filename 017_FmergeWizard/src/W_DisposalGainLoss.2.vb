@@ -34,12 +34,12 @@ errHandler:
                 End If
             End If
 
-            Call pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
-            Call pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
+            Call pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, e.ColumnIndex, True)
+            Call pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, e.ColumnIndex, True)
 
             ' Column 4 of the edited row is reset to the current closing rate before the grid is
             ' recalculated, so a rate typed there does not survive the edit.
-            dgAcquisitionII.Item(4, dgAcquisitionII.SelectedCells(0).RowIndex).Value = clsExtended.IsDBNumberNull(numAcqClosingRate.Text)
+            dgAcquisitionII.Item(4, e.RowIndex).Value = clsExtended.IsDBNumberNull(numAcqClosingRate.Text)
             pclsWPiecemealAcquisitionGoodwill.gf_CalculateDataGrid(dgAcquisitionII)
 
         End If
@@ -74,8 +74,8 @@ errHandler:
         If dgDisposalII.SelectedCells.Count > 0 Then
 
             dgDisposalII.SelectedCells(0).ErrorText = ""
-            Call pclsJournal.gf_GetChartOfAccDesc(dgDisposalII, dgDisposalII.SelectedCells(0).ColumnIndex, True)
-            Call pclsJournal.gf_GetChartOfAccType(dgDisposalII, dgDisposalII.SelectedCells(0).ColumnIndex, True)
+            Call pclsJournal.gf_GetChartOfAccDesc(dgDisposalII, e.ColumnIndex, True)
+            Call pclsJournal.gf_GetChartOfAccType(dgDisposalII, e.ColumnIndex, True)
 
         End If
 CleanUp:

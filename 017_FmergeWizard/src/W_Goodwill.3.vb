@@ -79,8 +79,8 @@ Partial Public Class W_Goodwill
     End Sub
 
     Private Sub dgDisposal_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgDisposal.CellEndEdit
-        ' The whole end-edit step runs only when a cell is selected. Later lookups use the first
-        ' selected cell's column, not e.ColumnIndex.
+        ' The whole end-edit step runs only when a cell is selected. Later lookups use
+        ' e.ColumnIndex, not the first selected cell's column.
         If dgDisposal.SelectedCells.Count > 0 Then
             dgDisposal.SelectedCells(0).ErrorText = ""
             ErrorProvider.Clear()
@@ -91,8 +91,8 @@ Partial Public Class W_Goodwill
                 strDebit = clsExtended.IsDBNumberNull(dgDisposal.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
                 dgDisposal.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = strDebit.ToString("N0")
             End If
-            pclsJournal.gf_GetChartOfAccDesc(dgDisposal, dgDisposal.SelectedCells(0).ColumnIndex, True)
-            pclsJournal.gf_GetChartOfAccType(dgDisposal, dgDisposal.SelectedCells(0).ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccDesc(dgDisposal, e.ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccType(dgDisposal, e.ColumnIndex, True)
 
             'goodwill balance checking
             With dgDisposal

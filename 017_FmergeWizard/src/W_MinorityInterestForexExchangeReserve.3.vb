@@ -107,8 +107,8 @@ Partial Public Class W_MinorityInterestForexExchangeReserve
             dgAcquisitionII.SelectedCells(0).ErrorText = ""
             ' The account description and type are filled before the grid is recalculated, so the
             ' totals see the updated row.
-            pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
-            pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, e.ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, e.ColumnIndex, True)
             pclsWPiecemealAcquisitionGoodwill.gf_CalculateDataGrid(dgAcquisitionII)
         End If
     End Sub
@@ -140,8 +140,8 @@ Partial Public Class W_MinorityInterestForexExchangeReserve
     Private Sub dgTrialBalance_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgTrialBalance.CellEndEdit
         If (dgTrialBalance.SelectedCells.Count > 0) Then
             dgTrialBalance.SelectedCells(0).ErrorText = ""
-            pclsJournal.gf_GetChartOfAccDesc(dgTrialBalance, dgTrialBalance.SelectedCells(0).ColumnIndex, True)
-            pclsJournal.gf_GetChartOfAccType(dgTrialBalance, dgTrialBalance.SelectedCells(0).ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccDesc(dgTrialBalance, e.ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccType(dgTrialBalance, e.ColumnIndex, True)
             pclsWPiecemealAcquisitionGoodwill.gf_CalculateDataGrid(dgTrialBalance)
         End If
     End Sub

@@ -79,8 +79,8 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
             ' This clears an earlier error on the cell before the chart of account description and
             ' type are looked up again.
             Me.dgAcquisitionII.SelectedCells(0).ErrorText = ""
-            pclsJournal.gf_GetChartOfAccDesc(Me.dgAcquisitionII, Me.dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
-            pclsJournal.gf_GetChartOfAccType(Me.dgAcquisitionII, Me.dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccDesc(Me.dgAcquisitionII, e.ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccType(Me.dgAcquisitionII, e.ColumnIndex, True)
 
             ' Grid totals are recalculated after the account details are refreshed, so they use
             ' the current row values.

@@ -202,13 +202,13 @@ Partial Public Class W_PiecemealDisposalGainLoss
             End If
             ' The account description and type are refreshed before the recalculation below reads
             ' the row.
-            Call pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
-            Call pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
+            Call pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, e.ColumnIndex, True)
+            Call pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, e.ColumnIndex, True)
 
-            ' Column 4 of the selected row takes the current acquisition closing rate before
+            ' Column 4 of the edited row takes the current acquisition closing rate before
             ' gf_CalculateDataGrid runs, so the totals use the rate now shown in
             ' numAcqClosingRate.
-            dgAcquisitionII.Item(4, dgAcquisitionII.SelectedCells(0).RowIndex).Value = IsDBNumberNull(numAcqClosingRate.Text)
+            dgAcquisitionII.Item(4, e.RowIndex).Value = IsDBNumberNull(numAcqClosingRate.Text)
             Call pclsWPiecemealAcquisitionGoodwill.gf_CalculateDataGrid(dgAcquisitionII)
         End If
     End Sub
@@ -242,8 +242,8 @@ Partial Public Class W_PiecemealDisposalGainLoss
             ' no recalculation. Exceptions are discarded without a message.
             If dgDisposalII.SelectedCells.Count > 0 Then
                 dgDisposalII.SelectedCells.Item(0).ErrorText = ""
-                Call pclsJournal.gf_GetChartOfAccDesc(dgDisposalII, dgDisposalII.SelectedCells(0).ColumnIndex, True)
-                Call pclsJournal.gf_GetChartOfAccType(dgDisposalII, dgDisposalII.SelectedCells(0).ColumnIndex, True)
+                Call pclsJournal.gf_GetChartOfAccDesc(dgDisposalII, e.ColumnIndex, True)
+                Call pclsJournal.gf_GetChartOfAccType(dgDisposalII, e.ColumnIndex, True)
             End If
         Catch ex As Exception
 

@@ -49,12 +49,12 @@ Partial Public Class W_PiecemealMinorityInterestDisposal
 #Region "Validation"
 
     Private Sub dgAcquisitionII_CellEndEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgAcquisitionII.CellEndEdit
-        ' Works on the first selected cell rather than the event's cell. It clears that cell's
+        ' Works on the event's cell whatever the selection. It clears the selected cell's
         ' error before the lookups fill in description and type.
         If dgAcquisitionII.SelectedCells.Count > 0 Then
             dgAcquisitionII.SelectedCells(0).ErrorText = ""
-            pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
-            pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, e.ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, e.ColumnIndex, True)
         End If
     End Sub
     ''' <summary>

@@ -242,10 +242,10 @@ Partial Public Class W_PiecemealOtherInvestmentDisposal
             ' does not remain after a valid entry.
             dgAcquisitionII.SelectedCells(0).ErrorText = ""
             'Validate COA Description
-            pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccDesc(dgAcquisitionII, e.ColumnIndex, True)
 
             'Validate COA Type
-            pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, dgAcquisitionII.SelectedCells(0).ColumnIndex, True)
+            pclsJournal.gf_GetChartOfAccType(dgAcquisitionII, e.ColumnIndex, True)
 
             'sum amount column
             pclsWPiecemealOtherInvestmentDisposal.gf_CalculateDataGrid(dgAcquisitionII)

@@ -295,22 +295,22 @@ Partial Public Class W_ProcessCOA
     End Sub
 
     ''' <summary>
-    ''' The row is taken from the selected cell, not from e. Cells 0, 2 and 4 that read as empty are
+    ''' The row is taken from e, not from the selected cell. Cells 0, 2 and 4 that read as empty are
     ''' set to an empty string before the code lookup runs.
     ''' </summary>
     Private Sub dgvMapFormula_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMapFormula.CellEndEdit
         If dgvMapFormula.SelectedCells.Count > 0 Then
             dgvMapFormula.SelectedCells(0).ErrorText = ""
-            If IsDBStrNull(dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(0).Value) = "" Then
-                dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(0).Value = ""
+            If IsDBStrNull(dgvMapFormula.Rows(e.RowIndex).Cells(0).Value) = "" Then
+                dgvMapFormula.Rows(e.RowIndex).Cells(0).Value = ""
             End If
-            If IsDBStrNull(dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(2).Value) = "" Then
-                dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(2).Value = ""
+            If IsDBStrNull(dgvMapFormula.Rows(e.RowIndex).Cells(2).Value) = "" Then
+                dgvMapFormula.Rows(e.RowIndex).Cells(2).Value = ""
             End If
-            If IsDBStrNull(dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(4).Value) = "" Then
-                dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(4).Value = ""
+            If IsDBStrNull(dgvMapFormula.Rows(e.RowIndex).Cells(4).Value) = "" Then
+                dgvMapFormula.Rows(e.RowIndex).Cells(4).Value = ""
             End If
-            pclsMappingFormula.gf_GetCode_MappingFormula(dgvMapFormula, dgvMapFormula.SelectedCells(0).RowIndex, dgvMapFormula.SelectedCells(0).ColumnIndex)
+            pclsMappingFormula.gf_GetCode_MappingFormula(dgvMapFormula, e.RowIndex, e.ColumnIndex)
         End If
     End Sub
 
@@ -396,10 +396,10 @@ Partial Public Class W_ProcessCOA
 
     Private Sub dgvMapResult_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMapResult.CellEndEdit
         If dgvMapResult.SelectedCells.Count > 0 Then
-            If IsDBStrNull(dgvMapResult.Rows(dgvMapResult.SelectedCells(0).RowIndex).Cells(0).Value) = "" Then
-                dgvMapResult.Rows(dgvMapResult.SelectedCells(0).RowIndex).Cells(0).Value = ""
+            If IsDBStrNull(dgvMapResult.Rows(e.RowIndex).Cells(0).Value) = "" Then
+                dgvMapResult.Rows(e.RowIndex).Cells(0).Value = ""
             End If
-            pclsWProcessCOA.gf_GetCode_AccountMapping(dgvMapResult, dgvMapResult.SelectedCells(0).ColumnIndex)
+            pclsWProcessCOA.gf_GetCode_AccountMapping(dgvMapResult, e.ColumnIndex)
         End If
     End Sub
 

@@ -138,23 +138,23 @@ Partial Public Class W_ProcessDisposalTB
     Private Sub dgvTBForex_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvTBForex.CellEndEdit
         If Me.dgvTBForex.SelectedCells.Count > 0 Then
             Me.dgvTBForex.SelectedCells(0).ErrorText = ""
-            pclsWProcessOBTB.gf_GetChartOfAccDesc(Me.dgvTBForex, Me.dgvTBForex.SelectedCells(0).ColumnIndex)
+            pclsWProcessOBTB.gf_GetChartOfAccDesc(Me.dgvTBForex, e.ColumnIndex)
 
             '===================================================================
             ' aug 2008
-            If Me.dgvTBForex.Rows(Me.dgvTBForex.SelectedCells(0).RowIndex).Cells(5).Value = 0 Then
+            If Me.dgvTBForex.Rows(e.RowIndex).Cells(5).Value = 0 Then
                 ' Same defaulting as at edit start: a zero rate is replaced by the closing rate
                 ' when that rate is positive.
                 If txtCurRate.Text > 0 Then
-                    Me.dgvTBForex.Rows(Me.dgvTBForex.SelectedCells(0).RowIndex).Cells(5).Value = txtCurRate.Text
+                    Me.dgvTBForex.Rows(e.RowIndex).Cells(5).Value = txtCurRate.Text
                 End If
             Else
-                Me.dgvTBForex.Rows(Me.dgvTBForex.SelectedCells(0).RowIndex).Cells(5).Value = Me.dgvTBForex.Rows(Me.dgvTBForex.SelectedCells(0).RowIndex).Cells(5).Value
+                Me.dgvTBForex.Rows(e.RowIndex).Cells(5).Value = Me.dgvTBForex.Rows(e.RowIndex).Cells(5).Value
             End If
 
             ' The converted columns 6 and 7 are recomputed after every edit so they follow the
             ' current balances and rate.
-            ForexComputation(Me.dgvTBForex.SelectedCells(0).RowIndex)
+            ForexComputation(e.RowIndex)
         End If
     End Sub
     Private Sub dgvTBForex_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvTBForex.CellLeave

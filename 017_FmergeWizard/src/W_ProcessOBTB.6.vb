@@ -271,12 +271,12 @@ Partial Public Class W_ProcessOBTB
     Private Sub dgvTBForex_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvTBForex.CellEndEdit
         If dgvTBForex.SelectedCells.Count > 0 Then
             dgvTBForex.SelectedCells(0).ErrorText = ""
-            pclsWProcessOBTB.gf_GetChartOfAccDesc(dgvTBForex, dgvTBForex.SelectedCells(0).ColumnIndex)
-            ForexComputation(dgvTBForex.SelectedCells(0).RowIndex)
+            pclsWProcessOBTB.gf_GetChartOfAccDesc(dgvTBForex, e.ColumnIndex)
+            ForexComputation(e.RowIndex)
 
-            dgvTBForex.Rows(dgvTBForex.SelectedCells(0).RowIndex).Cells(5).Value = gf_NumBoxFormatNumber(FormatNumber(IsDBNumberNull(dgvTBForex.Rows(dgvTBForex.SelectedCells(0).RowIndex).Cells(5).Value), 13))
-            dgvTBForex.Rows(dgvTBForex.SelectedCells(0).RowIndex).Cells(6).Value = FormatNumber(IsDBNumberNull(dgvTBForex.Rows(dgvTBForex.SelectedCells(0).RowIndex).Cells(6).Value), 0)
-            dgvTBForex.Rows(dgvTBForex.SelectedCells(0).RowIndex).Cells(7).Value = FormatNumber(IsDBNumberNull(dgvTBForex.Rows(dgvTBForex.SelectedCells(0).RowIndex).Cells(7).Value), 0)
+            dgvTBForex.Rows(e.RowIndex).Cells(5).Value = gf_NumBoxFormatNumber(FormatNumber(IsDBNumberNull(dgvTBForex.Rows(e.RowIndex).Cells(5).Value), 13))
+            dgvTBForex.Rows(e.RowIndex).Cells(6).Value = FormatNumber(IsDBNumberNull(dgvTBForex.Rows(e.RowIndex).Cells(6).Value), 0)
+            dgvTBForex.Rows(e.RowIndex).Cells(7).Value = FormatNumber(IsDBNumberNull(dgvTBForex.Rows(e.RowIndex).Cells(7).Value), 0)
         End If
     End Sub
 

@@ -389,8 +389,8 @@ Partial Public Class W_ProcessTB
         If Me.dgvTBForex.SelectedCells.Count > 0 Then
             Me.dgvTBForex.SelectedCells(0).ErrorText = ""
 
-            pclsWProcessOBTB.gf_GetChartOfAccDesc(Me.dgvTBForex, Me.dgvTBForex.SelectedCells(0).ColumnIndex)
-            Call ForexComputation(Me.dgvTBForex.SelectedCells(0).RowIndex)
+            pclsWProcessOBTB.gf_GetChartOfAccDesc(Me.dgvTBForex, e.ColumnIndex)
+            Call ForexComputation(e.RowIndex)
 
         End If
     End Sub
