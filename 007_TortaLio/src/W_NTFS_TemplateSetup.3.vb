@@ -76,7 +76,7 @@ Partial Public Class W_NTFS_TemplateSetup
                         objRow(0).Item("Row_ValuesDesc") = .Rows(e.RowIndex).Cells(e.ColumnIndex).Value
                     End If
                 End If
-                If .SelectedCells(0).RowIndex > 5 Then
+                If e.RowIndex > 5 Then
                     objRowTemp = dtblRowOption.Select("Fin_Notes_SubTranx_Code='" & .Rows(e.RowIndex).Cells("Fin_Notes_SubTranx_Code").Value & "'")
                     sedit = .Rows(e.RowIndex).Cells(e.ColumnIndex).Tag
                     ' A row option is created once per sub-transaction. A new row starts visible,

@@ -367,9 +367,9 @@ Public Class Trx_CashFlow_Template
                 End If
                 With pclsCashFlowStatement
                     .gf_TotalDebitCredit(Me.dgvTransferInOut, Me.txtTransferTotal)
-                    ' SelectedCells(0) is read again after the total, so the description is
-                    ' refreshed for the selected column, not e.ColumnIndex.
-                    .gf_GetChartOfAccDesc(Me.dgvTransferInOut, Me.dgvTransferInOut.SelectedCells(0).ColumnIndex)
+                    ' The description is refreshed after the total, for the edited column
+                    ' (e.ColumnIndex), whatever the selection.
+                    .gf_GetChartOfAccDesc(Me.dgvTransferInOut, e.ColumnIndex)
                 End With
             End If
         End If
@@ -407,7 +407,7 @@ Public Class Trx_CashFlow_Template
                 End If
                 With pclsCashFlowStatement
                     .gf_TotalDebitCredit(Me.dgvNonCashIncome, Me.txtIncomeTotal)
-                    .gf_GetChartOfAccDesc(Me.dgvNonCashIncome, Me.dgvNonCashIncome.SelectedCells(0).ColumnIndex)
+                    .gf_GetChartOfAccDesc(Me.dgvNonCashIncome, e.ColumnIndex)
                 End With
             End If
         End If
@@ -448,7 +448,7 @@ Public Class Trx_CashFlow_Template
                         dbcValue.Value = dblValue.ToString("N0")
                     End If
                     Call pclsCashFlowStatement.gf_TotalDebitCredit(Me.dgvMIAcqDisp, Me.txMIAcqDispTotal)
-                    Call pclsCashFlowStatement.gf_GetMiAcqDispDesc(Me.dgvMIAcqDisp, Me.dgvMIAcqDisp.SelectedCells(0).ColumnIndex)
+                    Call pclsCashFlowStatement.gf_GetMiAcqDispDesc(Me.dgvMIAcqDisp, e.ColumnIndex)
                 End If
             End If
         End With

@@ -149,21 +149,21 @@ Public Class Trx_Budget_JEntry_Template
                 ' Totals and balance are recomputed on every edit end and cell leave, so they
                 ' always reflect the grid as it stands.
                 pclsJournal.gf_TotalDebitCredit(Me.dgvDetails, Me.txtTotalDebit, Me.txtTotalCredit, Me.txtDiff)
-                If Me.dgvDetails.SelectedCells(0).ColumnIndex = 0 _
-            Or Me.dgvDetails.SelectedCells(0).ColumnIndex = 1 Then
+                If e.ColumnIndex = 0 _
+            Or e.ColumnIndex = 1 Then
                     ' bCellIsChange is set only by CellValueChanged on columns 0 or 1 outside
                     ' loading. The account description lookup and default retrieval therefore run
                     ' once per real change, and the flag is reset here.
                     If bCellIsChange = True Then
-                        pclsJournal.gf_GetChartOfAccDesc(Me.dgvDetails, Me.dgvDetails.SelectedCells(0).ColumnIndex, False)
-                        ' The Tag of column 0 in the selected row is passed to default retrieval.
-                        pclsTrxBudget_JEntry.RetrieveDefaultCustLocAssetBusiness(Me.cboEntity, Me.cboInvestingCo, Me.dgvDetails, Me.dgvDetails.Rows(Me.dgvDetails.SelectedCells(0).RowIndex).Cells(0).Tag)
+                        pclsJournal.gf_GetChartOfAccDesc(Me.dgvDetails, e.ColumnIndex, False)
+                        ' The Tag of column 0 in the edited row is passed to default retrieval.
+                        pclsTrxBudget_JEntry.RetrieveDefaultCustLocAssetBusiness(Me.cboEntity, Me.cboInvestingCo, Me.dgvDetails, Me.dgvDetails.Rows(e.RowIndex).Cells(0).Tag)
                         bCellIsChange = False
                     End If
-                ElseIf Me.dgvDetails.SelectedCells(0).ColumnIndex = 4 _
-                Or Me.dgvDetails.SelectedCells(0).ColumnIndex = 5 _
-                Or Me.dgvDetails.SelectedCells(0).ColumnIndex = 5 Then
-                    pclsJournal.gf_GetChartOfAccDesc(Me.dgvDetails, Me.dgvDetails.SelectedCells(0).ColumnIndex, False)
+                ElseIf e.ColumnIndex = 4 _
+                Or e.ColumnIndex = 5 _
+                Or e.ColumnIndex = 5 Then
+                    pclsJournal.gf_GetChartOfAccDesc(Me.dgvDetails, e.ColumnIndex, False)
                 End If
             End If
         End With

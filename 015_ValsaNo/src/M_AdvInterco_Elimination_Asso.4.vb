@@ -285,10 +285,10 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                 If e.ColumnIndex = .Columns("Select").Index Then
                     ' Only ticking adds a shareholding row. Unticking leaves any existing row in
                     ' place.
-                    If .Item(.Columns("Select").Index, .SelectedCells(0).RowIndex).Value Then
+                    If .Item(.Columns("Select").Index, e.RowIndex).Value Then
                         iRowCount = 0
-                        strICCode = .Item(.Columns("Fin_Entity_Main_Code").Index, .SelectedCells(0).RowIndex).Value
-                        strICReference = .Item(.Columns("EntityReference").Index, .SelectedCells(0).RowIndex).Value
+                        strICCode = .Item(.Columns("Fin_Entity_Main_Code").Index, e.RowIndex).Value
+                        strICReference = .Item(.Columns("EntityReference").Index, e.RowIndex).Value
                         If dgvShareholding.Rows.Count > 0 Then
                             For i = 0 To dgvShareholding.Rows.Count - 1
                                 ' A row matches on both the entity code Tag and the reference Tag,
@@ -308,7 +308,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                             ' The code is kept in the Tag and the description is shown as the
                             ' value, the same split the exclusion grid uses.
                             dgvShareholding.Rows(i).Cells("SellEntity").Tag = strICCode
-                            dgvShareholding.Rows(i).Cells("SellEntity").Value = .Item(.Columns("Description").Index, .SelectedCells(0).RowIndex).Value
+                            dgvShareholding.Rows(i).Cells("SellEntity").Value = .Item(.Columns("Description").Index, e.RowIndex).Value
                             ' A new row takes the tax category from the header combo, or stays
                             ' blank when none is chosen.
                             If cboTaxRateCategory.Text.Trim = "" Then

@@ -67,12 +67,12 @@ Partial Public Class M_AdvInterco_Elimination_Asso
             If .SelectedCells.Count > 0 Then
                 .SelectedCells(0).ErrorText = ""
                 If e.ColumnIndex = .Columns("Percentage").Index Then
-                    DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("Percentage").Index, .SelectedCells(0).RowIndex).Value))
-                    .Item(.Columns("Percentage").Index, .SelectedCells(0).RowIndex).Style.BackColor = Color.White
+                    DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("Percentage").Index, e.RowIndex).Value))
+                    .Item(.Columns("Percentage").Index, e.RowIndex).Style.BackColor = Color.White
                 End If
                 If e.ColumnIndex = .Columns("NCI").Index Then
-                    DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("NCI").Index, .SelectedCells(0).RowIndex).Value))
-                    .Item(.Columns("NCI").Index, .SelectedCells(0).RowIndex).Style.BackColor = Color.White
+                    DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("NCI").Index, e.RowIndex).Value))
+                    .Item(.Columns("NCI").Index, e.RowIndex).Style.BackColor = Color.White
                 End If
             End If
         End With
@@ -157,12 +157,12 @@ Partial Public Class M_AdvInterco_Elimination_Asso
             If .SelectedCells.Count > 0 Then
                 .SelectedCells(0).ErrorText = ""
                 If e.ColumnIndex = .Columns("Percentage").Index Then
-                    DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("Percentage").Index, .SelectedCells(0).RowIndex).Value))
-                    .Item(.Columns("Percentage").Index, .SelectedCells(0).RowIndex).Style.BackColor = Color.White
+                    DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("Percentage").Index, e.RowIndex).Value))
+                    .Item(.Columns("Percentage").Index, e.RowIndex).Style.BackColor = Color.White
                 End If
                 If e.ColumnIndex = .Columns("NCI").Index Then
-                    DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("NCI").Index, .SelectedCells(0).RowIndex).Value))
-                    .Item(.Columns("NCI").Index, .SelectedCells(0).RowIndex).Style.BackColor = Color.White
+                    DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("NCI").Index, e.RowIndex).Value))
+                    .Item(.Columns("NCI").Index, e.RowIndex).Style.BackColor = Color.White
                 End If
             End If
         End With

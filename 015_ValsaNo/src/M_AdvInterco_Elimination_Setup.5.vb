@@ -41,10 +41,10 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                 If e.ColumnIndex = .Columns("Select").Index Then
                     ' Only a checked Select cell adds a row. Unchecking an entity never removes
                     ' its elimination row here.
-                    If .Rows(.SelectedCells(0).RowIndex).Cells(dgv.Columns("Select").Index).Value Then
+                    If .Rows(e.RowIndex).Cells(dgv.Columns("Select").Index).Value Then
                         iEntityExist = 0
-                        sEntityCode = .Rows(.SelectedCells(0).RowIndex).Cells(.Columns("Fin_Entity_Main_Code").Index).Value
-                        sEntityRef = .Rows(.SelectedCells(0).RowIndex).Cells(.Columns("EntityReference").Index).Value
+                        sEntityCode = .Rows(e.RowIndex).Cells(.Columns("Fin_Entity_Main_Code").Index).Value
+                        sEntityRef = .Rows(e.RowIndex).Cells(.Columns("EntityReference").Index).Value
                         ' An entity gets at most one elimination row. A row counts as existing
                         ' only when both its SellEntity tag and its EntityReference tag match.
                         If dgvElimination.Rows.Count > 0 Then
@@ -64,7 +64,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                             dgvElimination.Rows.Add()
                             r = dgvElimination.Rows.Count - 1
                             dgvElimination.Rows(r).Cells("SellEntity").Tag = sEntityCode
-                            dgvElimination.Rows(r).Cells("SellEntity").Value = .Rows(.SelectedCells(0).RowIndex).Cells(.Columns("Description").Index).Value
+                            dgvElimination.Rows(r).Cells("SellEntity").Value = .Rows(e.RowIndex).Cells(.Columns("Description").Index).Value
                             ' A new row takes the tax category currently chosen in the combo. A
                             ' blank combo leaves the row's category blank.
                             If Me.cboTaxRateCategory.Text.Trim = "" Then
@@ -241,14 +241,14 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                 .SelectedCells(0).ErrorText = ""
                 If e.ColumnIndex = .Columns("Percentage").Index Then
                     Dim dblValue As Object
-                    dblValue = FMergeBusiness.clsExtended.IsDBNumberNull(Me.dgvElimination.Item(Me.dgvElimination.Columns("Percentage").Index, Me.dgvElimination.SelectedCells(0).RowIndex).Value)
+                    dblValue = FMergeBusiness.clsExtended.IsDBNumberNull(Me.dgvElimination.Item(Me.dgvElimination.Columns("Percentage").Index, e.RowIndex).Value)
                     DrateTix.clsExtend.gf_NumBoxFormatNumber(dblValue)
-                    Me.dgvElimination.Item(Me.dgvElimination.Columns("Percentage").Index, Me.dgvElimination.SelectedCells(0).RowIndex).Style.BackColor = Color.White
-                    dblNCI = FMergeBusiness.clsExtended.IsDBNumberNull(Me.dgvElimination.Item(Me.dgvElimination.Columns("Percentage").Index, Me.dgvElimination.SelectedCells(0).RowIndex).Value)
+                    Me.dgvElimination.Item(Me.dgvElimination.Columns("Percentage").Index, e.RowIndex).Style.BackColor = Color.White
+                    dblNCI = FMergeBusiness.clsExtended.IsDBNumberNull(Me.dgvElimination.Item(Me.dgvElimination.Columns("Percentage").Index, e.RowIndex).Value)
                     ' The NCI cell is set to 100 minus the Percentage value, so the two always add
                     ' up to 100. For example, 80 gives an NCI of 20, and 100 gives 0.
                     dblPercent = (1 - (dblNCI / 100)) * 100
-                    Me.dgvElimination.Item(Me.dgvElimination.Columns("NCI").Index, Me.dgvElimination.SelectedCells(0).RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(dblPercent))
+                    Me.dgvElimination.Item(Me.dgvElimination.Columns("NCI").Index, e.RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(dblPercent))
                 End If
             End If
         End With
@@ -296,14 +296,14 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                 .SelectedCells(0).ErrorText = ""
                 If e.ColumnIndex = .Columns("Percentage").Index Then
                     Dim dblValue As Object
-                    dblValue = FMergeBusiness.clsExtended.IsDBNumberNull(.Item(.Columns("Percentage").Index, .SelectedCells(0).RowIndex).Value)
+                    dblValue = FMergeBusiness.clsExtended.IsDBNumberNull(.Item(.Columns("Percentage").Index, e.RowIndex).Value)
                     DrateTix.clsExtend.gf_NumBoxFormatNumber(dblValue)
-                    .Item(.Columns("Percentage").Index, .SelectedCells(0).RowIndex).Style.BackColor = Color.White
-                    dblNCI = FMergeBusiness.clsExtended.IsDBNumberNull(.Item(.Columns("Percentage").Index, .SelectedCells(0).RowIndex).Value)
+                    .Item(.Columns("Percentage").Index, e.RowIndex).Style.BackColor = Color.White
+                    dblNCI = FMergeBusiness.clsExtended.IsDBNumberNull(.Item(.Columns("Percentage").Index, e.RowIndex).Value)
                     ' Same derivation as the elimination grid: NCI is 100 minus Percentage, so 75
                     ' gives 25.
                     dblPercent = (1 - (dblNCI / 100)) * 100
-                    .Item(.Columns("NCI").Index, .SelectedCells(0).RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(dblPercent))
+                    .Item(.Columns("NCI").Index, e.RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(dblPercent))
                 End If
             End If
         End With
