@@ -246,11 +246,11 @@ Public Class M_Region
             ' Keeps the grid position that NavigateUp and NavigateDown step from.
             iCurRow = dgvSummary.dgvData.CurrentRow.Index
             sFinCode = dgvSummary.dgvData.CurrentRow.Cells(0).Value
+            ' DeleteDirty is passed to gf_DeleteInfo. It is 1 after a record is opened and 0 after
+            ' returning to the summary tab, Add, a delete, Save and New or a failed load.
+            DeleteDirty = 1
             RetrieveFormData(sFinCode)
             txtRegionCode.Focus()
-            ' DeleteDirty is passed to gf_DeleteInfo. It is 1 after a record is opened and 0 after
-            ' returning to the summary tab, Add, a delete or Save and New.
-            DeleteDirty = 1
             mblnDirty = Modified.No
         End If
 
@@ -293,6 +293,7 @@ Public Class M_Region
             gclsError.gf_ErrorHandler(ex)
             ClearForm()
             Me.sFinCode = ""
+            DeleteDirty = 0
         End Try
     End Sub
 
@@ -383,6 +384,7 @@ Public Class M_Region
             gclsError.gf_ErrorHandler(ex)
             ClearForm()
             sFinCode = ""
+            DeleteDirty = 0
         End Try
     End Sub
 
