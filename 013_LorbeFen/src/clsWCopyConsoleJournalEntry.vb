@@ -51,7 +51,8 @@ Public Class clsWCopyConsoleJournalEntry
             lblPeriod.Text = pgTransactionYearType
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_IntializeForm = False
         End Try
 
     End Function
@@ -140,6 +141,8 @@ Public Class clsWCopyConsoleJournalEntry
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_ReversePreviousJournal = False
         End Try
 
     End Function

@@ -1041,7 +1041,8 @@ Public Class clsWIntercoJournal
 
             Exit Function
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_ReversePreviousJournal = False
         End Try
     End Function
 
