@@ -210,12 +210,12 @@ Public Class Trx_AuditAdjustment_Template
             ' value.
             pclsJournalEntry.gf_TotalDebitCredit(dgvDetails, txtTotalDebit, txtTotalCredit, txtDiff)
 
-            pclsAuditAdjustment.gf_AuditAdjGetChartOfAccDesc(dgvDetails, dgvDetails.SelectedCells(0).ColumnIndex, False)
+            pclsAuditAdjustment.gf_AuditAdjGetChartOfAccDesc(dgvDetails, e.ColumnIndex, False)
 
-            If dgvDetails.SelectedCells(0).ColumnIndex = 0 Or dgvDetails.SelectedCells(0).ColumnIndex = 1 Then 'condition on column index for chart of acc code N customer
+            If e.ColumnIndex = 0 Or e.ColumnIndex = 1 Then 'condition on column index for chart of acc code N customer
                 ' IIf evaluates both arguments, so both lookups are read whichever one has a
                 ' value. The group code wins when it is not empty.
-                pclsAuditAdjustment.AuditAdjRetrieveDefaultCustLocAssetBusiness(IIf(cboInvestingCo.Text("Fin_Entity_Main_Code") <> "", cboInvestingCo.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code")), dgvDetails, dgvDetails.Rows(dgvDetails.SelectedCells(0).RowIndex).Cells(0).Tag)
+                pclsAuditAdjustment.AuditAdjRetrieveDefaultCustLocAssetBusiness(IIf(cboInvestingCo.Text("Fin_Entity_Main_Code") <> "", cboInvestingCo.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code")), dgvDetails, dgvDetails.Rows(e.RowIndex).Cells(0).Tag)
 
             End If
         End If

@@ -223,8 +223,8 @@ Partial Public Class Trx_CashFlow_Extra_Entry
                 If e.ColumnIndex = .Columns("Amount").Index Then
 
                     ' An empty amount is written back in the display format.
-                    .Rows(.SelectedCells(0).RowIndex).Cells("Amount").Value = _
-                        clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Rows(.SelectedCells(0).RowIndex).Cells("Amount").Value), False)
+                    .Rows(e.RowIndex).Cells("Amount").Value = _
+                        clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Rows(e.RowIndex).Cells("Amount").Value), False)
                 End If
 
                 ' The total is worked out after every edit, because a reset can set an amount back

@@ -199,17 +199,17 @@ Public Class Trx_OtherComprehensiveIcomeTemplate
 
                 ' The category check runs only when the cell's Tag gives a nonzero number. Column
                 ' 0 is checked as category and column 1 as "SubCategory".
-                If .SelectedCells(0).ColumnIndex = 0 Then
-                    If clsExtended.IsDBNumberNothing(.Item(0, .SelectedCells(0).RowIndex).Tag) = 0 Then
+                If e.ColumnIndex = 0 Then
+                    If clsExtended.IsDBNumberNothing(.Item(0, e.RowIndex).Tag) = 0 Then
                     Else
-                        pclsOthersComprehensiveIncome.gf_OCICategoryChk(dgvDetails, .SelectedCells(0).ColumnIndex, .SelectedCells(0).RowIndex, "")
+                        pclsOthersComprehensiveIncome.gf_OCICategoryChk(dgvDetails, e.ColumnIndex, e.RowIndex, "")
                     End If
                 End If
 
-                If .SelectedCells(0).ColumnIndex = 1 Then
-                    If clsExtended.IsDBNumberNothing(.Item(1, .SelectedCells(0).RowIndex).Tag) = 0 Then
+                If e.ColumnIndex = 1 Then
+                    If clsExtended.IsDBNumberNothing(.Item(1, e.RowIndex).Tag) = 0 Then
                     Else
-                        pclsOthersComprehensiveIncome.gf_OCICategoryChk(dgvDetails, .SelectedCells(0).ColumnIndex, .SelectedCells(0).RowIndex, "SubCategory")
+                        pclsOthersComprehensiveIncome.gf_OCICategoryChk(dgvDetails, e.ColumnIndex, e.RowIndex, "SubCategory")
                     End If
                 End If
 
@@ -223,8 +223,8 @@ Public Class Trx_OtherComprehensiveIcomeTemplate
 
     ''' <summary>
     ''' Leaving a cell runs the same formatting and totals as ending an edit, so totals stay current
-    ''' even when a cell is left without editing. SelectedCells(0) still refers to the cell being
-    ''' left.
+    ''' even when a cell is left without editing. e carries the cell being left, and the category
+    ''' check runs for that cell.
     ''' </summary>
     Private Sub dgvDetails_CellLeave(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetails.CellLeave
         dgvDetails_CellEndEdit(sender, e)

@@ -399,20 +399,20 @@ Public Class W_COAMapping
 
                 ' Empty or DBNull values in columns 0, 2 and 4 are set to "" before the codes are
                 ' resolved.
-                If clsExtended.IsDBStrNull(dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(0).Value) = "" Then
-                    dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(0).Value = ""
+                If clsExtended.IsDBStrNull(dgvMapFormula.Rows(e.RowIndex).Cells(0).Value) = "" Then
+                    dgvMapFormula.Rows(e.RowIndex).Cells(0).Value = ""
                 End If
 
 
-                If clsExtended.IsDBStrNull(dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(2).Value) = "" Then
-                    dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(2).Value = ""
+                If clsExtended.IsDBStrNull(dgvMapFormula.Rows(e.RowIndex).Cells(2).Value) = "" Then
+                    dgvMapFormula.Rows(e.RowIndex).Cells(2).Value = ""
                 End If
 
-                If clsExtended.IsDBStrNull(dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(4).Value) = "" Then
-                    dgvMapFormula.Rows(dgvMapFormula.SelectedCells(0).RowIndex).Cells(4).Value = ""
+                If clsExtended.IsDBStrNull(dgvMapFormula.Rows(e.RowIndex).Cells(4).Value) = "" Then
+                    dgvMapFormula.Rows(e.RowIndex).Cells(4).Value = ""
                 End If
 
-                pclsMappingFormula.gf_GetCode_MappingFormula(dgvMapFormula, dgvMapFormula.SelectedCells.Item(0).RowIndex, dgvMapFormula.SelectedCells.Item(0).ColumnIndex)
+                pclsMappingFormula.gf_GetCode_MappingFormula(dgvMapFormula, e.RowIndex, e.ColumnIndex)
 
             End If
         End If
@@ -493,14 +493,14 @@ Public Class W_COAMapping
             If .SelectedCells.Count > 0 Then
                 ' Only COA_Code and Description edits are saved. Because CellLeave also calls
                 ' this, just leaving such a cell marks the mapping dirty.
-                If .SelectedCells.Item(0).ColumnIndex = .Columns("COA_Code").Index Or .SelectedCells(0).ColumnIndex = .Columns("Description").Index Then
+                If e.ColumnIndex = .Columns("COA_Code").Index Or e.ColumnIndex = .Columns("Description").Index Then
                     blnUseExistingDirty = True
                     Me.Enabled = False
                     Try
-                        pclsWMapping.gf_GetChartOfAccDesc(dgvMapping, dgvMapping.SelectedCells.Item(0).ColumnIndex)
+                        pclsWMapping.gf_GetChartOfAccDesc(dgvMapping, e.ColumnIndex)
                         ' The Tags of columns 0 and 3 in the edited row identify the record to
                         ' update.
-                        pclsWMapping.gf_UpdateRecord(dgvMapping.Item(0, dgvMapping.SelectedCells(0).RowIndex).Tag, dgvMapping.Item(3, dgvMapping.SelectedCells(0).RowIndex).Tag)
+                        pclsWMapping.gf_UpdateRecord(dgvMapping.Item(0, e.RowIndex).Tag, dgvMapping.Item(3, e.RowIndex).Tag)
                         Me.Enabled = True
                     Catch
                         Me.Enabled = True
