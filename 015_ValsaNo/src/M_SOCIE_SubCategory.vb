@@ -157,7 +157,7 @@ Public Class M_SOCIE_SubCategory
             dgvSubCategory.SelectedCells(0).ErrorText = ""
 
             If bCellIsChange = True Then
-                Call pclsJournal.gf_GetChartOfAccDesc(dgvSubCategory, dgvSubCategory.SelectedCells(0).ColumnIndex, False)
+                Call pclsJournal.gf_GetChartOfAccDesc(dgvSubCategory, e.ColumnIndex, False)
                 bCellIsChange = False
             End If
         End If

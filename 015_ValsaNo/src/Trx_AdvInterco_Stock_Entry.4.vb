@@ -128,12 +128,11 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
                 End If
                 ' This runs after every edit, including right after the Stock and Entity resets
                 ' above cleared the currency tag. While the holding combo is hidden, an empty tag
-                ' on the row of the first selected cell is refilled with the default currency and
-                ' tag "1".
+                ' on the edited row is refilled with the default currency and tag "1".
                 If cboImmediateHolding.Visible = False Then
-                    If clsExtended.IsDBStrNull(.Item(.Columns("EntityCurrency").Index, .SelectedCells(0).RowIndex).Tag) = "" Then
-                        .Item(.Columns("EntityCurrency").Index, .SelectedCells(0).RowIndex).Tag = "1"
-                        .Item(.Columns("EntityCurrency").Index, .SelectedCells(0).RowIndex).Value = numAddAvrDesc.Text
+                    If clsExtended.IsDBStrNull(.Item(.Columns("EntityCurrency").Index, e.RowIndex).Tag) = "" Then
+                        .Item(.Columns("EntityCurrency").Index, e.RowIndex).Tag = "1"
+                        .Item(.Columns("EntityCurrency").Index, e.RowIndex).Value = numAddAvrDesc.Text
                     End If
                 End If
 
@@ -308,7 +307,7 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
                             .Item(.Columns("UnrealProfit").Index, e.RowIndex).Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("InventoryAmt").Index, e.RowIndex).Value) * clsExtended.IsDBNumberNull(.Item(.Columns("ProfitMargin").Index, e.RowIndex).Value) / 100, False)
                         End If
                     Catch ex As Exception
-                        .Item(.Columns("UnrealProfit").Index, .SelectedCells(0).RowIndex).Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("InventoryAmt").Index, e.RowIndex).Value) * clsExtended.IsDBNumberNull(.Item(.Columns("ProfitMargin").Index, e.RowIndex).Value) / 100, False)
+                        .Item(.Columns("UnrealProfit").Index, e.RowIndex).Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("InventoryAmt").Index, e.RowIndex).Value) * clsExtended.IsDBNumberNull(.Item(.Columns("ProfitMargin").Index, e.RowIndex).Value) / 100, False)
                     End Try
                 End If
                 If e.ColumnIndex = .Columns("InventoryAmt").Index Then
@@ -357,7 +356,7 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
                             .Item(.Columns("UnrealProfit").Index, e.RowIndex).Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("InventoryAmt").Index, e.RowIndex).Value) * clsExtended.IsDBNumberNull(.Item(.Columns("ProfitMargin").Index, e.RowIndex).Value) / 100, False)
                         End If
                     Catch ex As Exception
-                        .Item(.Columns("UnrealProfit").Index, .SelectedCells(0).RowIndex).Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("InventoryAmt").Index, e.RowIndex).Value) * clsExtended.IsDBNumberNull(.Item(.Columns("ProfitMargin").Index, e.RowIndex).Value) / 100, False)
+                        .Item(.Columns("UnrealProfit").Index, e.RowIndex).Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("InventoryAmt").Index, e.RowIndex).Value) * clsExtended.IsDBNumberNull(.Item(.Columns("ProfitMargin").Index, e.RowIndex).Value) / 100, False)
                     End Try
                 End If
                 If e.ColumnIndex = .Columns("Rate").Index Then

@@ -227,27 +227,27 @@ Public Class Trx_Interco_Offset_Entry
                     'Chart of Acount Type
                     Dim pstrAccType As String = ""
                     Dim pstrBSPL As String = ""
-                    If .SelectedCells(0).ColumnIndex = .Columns("AccCode").Index Or .SelectedCells(0).ColumnIndex = .Columns("AccDesc").Index Then
+                    If e.ColumnIndex = .Columns("AccCode").Index Or e.ColumnIndex = .Columns("AccDesc").Index Then
                         ' The description lookup runs only after a real value change in this row.
                         ' CellValueChanged sets the flag, and it is cleared here so that leaving
                         ' the cell again does not repeat the lookup.
                         If bCellIsChange = True Then
                             'Get The Discription
-                            pclsTrxIntercoOffsetEntry.gf_GetChartOfAccDesc(dgvOffset, .SelectedCells(0).ColumnIndex)
+                            pclsTrxIntercoOffsetEntry.gf_GetChartOfAccDesc(dgvOffset, e.ColumnIndex)
                             bCellIsChange = False
                         End If
                     End If
-                    pclsTrxIntercoOffsetEntry.gf_GetChartOfAccType(dgvOffset, .SelectedCells(0).RowIndex, pstrAccType, pstrBSPL)
+                    pclsTrxIntercoOffsetEntry.gf_GetChartOfAccType(dgvOffset, e.RowIndex, pstrAccType, pstrBSPL)
                     'Main Code
                     If cboImmediateHolding.Visible = False Then
                         ' The account code is held in the cell's Tag, not its Value. An empty Tag
                         ' means no account is chosen yet, and the currency and rate are left
                         ' alone.
-                        If FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("AccCode").Index, .SelectedCells(0).RowIndex).Tag) <> "" Then
+                        If FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("AccCode").Index, e.RowIndex).Tag) <> "" Then
                             'Added the Account currency if entered the account code
-                            If FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("EntityCurrency").Index, .SelectedCells(0).RowIndex).Tag) = "" Then
-                                .Item(.Columns("EntityCurrency").Index, .SelectedCells(0).RowIndex).Tag = "1"
-                                .Item(.Columns("EntityCurrency").Index, .SelectedCells(0).RowIndex).Value = numClosingDesc.Text
+                            If FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("EntityCurrency").Index, e.RowIndex).Tag) = "" Then
+                                .Item(.Columns("EntityCurrency").Index, e.RowIndex).Tag = "1"
+                                .Item(.Columns("EntityCurrency").Index, e.RowIndex).Value = numClosingDesc.Text
                             End If
                         End If
                     End If
@@ -257,8 +257,8 @@ Public Class Trx_Interco_Offset_Entry
                         ' then locked. A row with ManualRate True keeps its typed rate and stays
                         ' editable. If ManualRate cannot be compared as a Boolean, the Catch below
                         ' picks closing or average by account type and locks the rate.
-                        If .Item(.Columns("ManualRate").Index, .SelectedCells(0).RowIndex).Value = False Then
-                            If FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("AccCode").Index, .SelectedCells(0).RowIndex).Tag) <> "" Then
+                        If .Item(.Columns("ManualRate").Index, e.RowIndex).Value = False Then
+                            If FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("AccCode").Index, e.RowIndex).Tag) <> "" Then
                                 ' Non-reference entity: a BS account with BSPL "51" takes the
                                 ' equity rate, falling back to the closing rate when that rate is
                                 ' 0. Other BS accounts take the closing rate, and any other
@@ -272,30 +272,30 @@ Public Class Trx_Interco_Offset_Entry
                                             ' The equity rate is looked up by period code, account
                                             ' code and this entity's main code. The contra path
                                             ' below uses the contra entity's code instead.
-                                            dBEquity = pclsTrxIntercoOffsetEntry.gf_RetrieveEquityRate(cboPeriod.Text("Fin_Period_Code"), FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("AccCode").Index, .SelectedCells(0).RowIndex).Tag), cboEntity.Text("Fin_Entity_Main_Code"))
+                                            dBEquity = pclsTrxIntercoOffsetEntry.gf_RetrieveEquityRate(cboPeriod.Text("Fin_Period_Code"), FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("AccCode").Index, e.RowIndex).Tag), cboEntity.Text("Fin_Entity_Main_Code"))
                                             If dBEquity <> 0 Then
-                                                .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(dBEquity)
+                                                .Item(.Columns("Rate").Index, e.RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(dBEquity)
                                             Else
-                                                .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numClosingRate.Text))
+                                                .Item(.Columns("Rate").Index, e.RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numClosingRate.Text))
                                             End If
                                         Else
-                                            .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numClosingRate.Text))
+                                            .Item(.Columns("Rate").Index, e.RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numClosingRate.Text))
                                         End If
                                     Else
-                                        .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numAddAvrRate.Text))
+                                        .Item(.Columns("Rate").Index, e.RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numAddAvrRate.Text))
                                     End If
                                 Else
                                     ' Reference entity: the EntityCurrency tag decides the source.
                                     ' "1" uses this entity's closing or average rate. Any other
                                     ' non-empty tag uses the contra entity's rate. An empty tag
                                     ' gives a rate of 0.
-                                    Dim pstrCode As String = FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("EntityCurrency").Index, .SelectedCells(0).RowIndex).Tag)
+                                    Dim pstrCode As String = FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("EntityCurrency").Index, e.RowIndex).Tag)
                                     If pstrCode <> "" Then
                                         If pstrCode = "1" Then 'only enabled if currency = 1 (if currency not equal to local currency)
                                             If pstrAccType = "BS" Then
-                                                .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numClosingRate.Text))
+                                                .Item(.Columns("Rate").Index, e.RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numClosingRate.Text))
                                             Else
-                                                .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numAddAvrRate.Text))
+                                                .Item(.Columns("Rate").Index, e.RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numAddAvrRate.Text))
                                             End If
                                         Else
                                             'Check if immeidate holding is entered
@@ -308,7 +308,7 @@ Public Class Trx_Interco_Offset_Entry
                                                 ' disposed once its text has been copied into the
                                                 ' cell.
                                                 clsExtended.gf_RetrieveCurrency(pstrRefCurrencyValue, pnumRefRate, cboPeriod, pstrAccType)
-                                                .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(pnumRefRate.Text))
+                                                .Item(.Columns("Rate").Index, e.RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(pnumRefRate.Text))
                                                 pnumRefRate.Dispose()
                                                 ' For BSPL "51" the equity rate of the contra entity
                                                 ' replaces the contra rate only when it is non-zero.
@@ -316,52 +316,52 @@ Public Class Trx_Interco_Offset_Entry
                                                 If pstrBSPL = "51" Then
                                                     Dim dBEquity As Double
                                                     dBEquity = 0
-                                                    dBEquity = pclsTrxIntercoOffsetEntry.gf_RetrieveEquityRate(cboPeriod.Text("Fin_Period_Code"), FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("AccCode").Index, .SelectedCells(0).RowIndex).Tag), pstrRefCurrencyValue)
+                                                    dBEquity = pclsTrxIntercoOffsetEntry.gf_RetrieveEquityRate(cboPeriod.Text("Fin_Period_Code"), FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("AccCode").Index, e.RowIndex).Tag), pstrRefCurrencyValue)
                                                     If dBEquity <> 0 Then
-                                                        .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(dBEquity)
+                                                        .Item(.Columns("Rate").Index, e.RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(dBEquity)
                                                     End If
                                                 End If
                                                 'End of get the retained equity
                                             Else
                                                 ' With no contra entity chosen the rate is 0, so the
                                                 ' local amount for this row also becomes 0.
-                                                .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value = 0
+                                                .Item(.Columns("Rate").Index, e.RowIndex).Value = 0
                                             End If
                                         End If
                                     Else
-                                        .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value = 0
+                                        .Item(.Columns("Rate").Index, e.RowIndex).Value = 0
                                     End If
                                 End If
                             End If
                             ' An automatically assigned rate is locked even when the branch above
                             ' left the value unchanged.
-                            .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Style.BackColor = Color.Beige
-                            .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).ReadOnly = True
+                            .Item(.Columns("Rate").Index, e.RowIndex).Style.BackColor = Color.Beige
+                            .Item(.Columns("Rate").Index, e.RowIndex).ReadOnly = True
                         Else
-                            .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Style.BackColor = Color.White
-                            .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).ReadOnly = False
+                            .Item(.Columns("Rate").Index, e.RowIndex).Style.BackColor = Color.White
+                            .Item(.Columns("Rate").Index, e.RowIndex).ReadOnly = False
                         End If
                     Catch ex As Exception
-                        If FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("AccCode").Index, .SelectedCells(0).RowIndex).Tag) <> "" Then
+                        If FMergeBusiness.clsExtended.IsDBStrNull(.Item(.Columns("AccCode").Index, e.RowIndex).Tag) <> "" Then
                             If pstrAccType = "BS" Then
-                                .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numClosingRate.Text))
+                                .Item(.Columns("Rate").Index, e.RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numClosingRate.Text))
                             Else
-                                .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numAddAvrRate.Text))
+                                .Item(.Columns("Rate").Index, e.RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numAddAvrRate.Text))
                             End If
                         End If
-                        .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Style.BackColor = Color.Beige
-                        .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).ReadOnly = True
+                        .Item(.Columns("Rate").Index, e.RowIndex).Style.BackColor = Color.Beige
+                        .Item(.Columns("Rate").Index, e.RowIndex).ReadOnly = True
                     End Try
 
                     ' A typed rate is normalised to the number box format before it is used in the
                     ' local amount.
                     If e.ColumnIndex = .Columns("Rate").Index Then
-                        .Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(.Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value))
+                        .Item(.Columns("Rate").Index, e.RowIndex).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(.Item(.Columns("Rate").Index, e.RowIndex).Value))
                     End If
                     ' Local amount is always recomputed as Amount times Rate, whatever set the
                     ' rate. For example, an amount of 1,000 at a rate of 3.25 gives 3,250. Rows
                     ' without an account code keep their old rate but still get this product.
-                    .Item(.Columns("LocalAmt").Index, .SelectedCells(0).RowIndex).Value = FMergeBusiness.clsExtended.FormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(.Item(.Columns("Amount").Index, .SelectedCells(0).RowIndex).Value) * FMergeBusiness.clsExtended.IsDBNumberNull(.Item(.Columns("Rate").Index, .SelectedCells(0).RowIndex).Value), False)
+                    .Item(.Columns("LocalAmt").Index, e.RowIndex).Value = FMergeBusiness.clsExtended.FormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(.Item(.Columns("Amount").Index, e.RowIndex).Value) * FMergeBusiness.clsExtended.IsDBNumberNull(.Item(.Columns("Rate").Index, e.RowIndex).Value), False)
                 End If
             End With
         Catch ex As Exception
