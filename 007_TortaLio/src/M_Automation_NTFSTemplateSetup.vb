@@ -93,8 +93,9 @@ Public Class M_Automation_NTFSTemplateSetup
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
-            ' Runs on every path, including after a swallowed exception, so the loading circle
+            ' Runs on every path, including after a reported exception, so the loading circle
             ' always stops.
             Me.Cursor = Cursors.Default
             System.Windows.Forms.Application.DoEvents()

@@ -453,6 +453,7 @@ Retrieve:
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             ' Repeats the restore steps, so the form is re-enabled and the cursor reset even if
             ' the Catch block itself throws.

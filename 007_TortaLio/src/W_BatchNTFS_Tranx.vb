@@ -547,6 +547,7 @@ Public Class W_BatchNTFS_Tranx
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()
