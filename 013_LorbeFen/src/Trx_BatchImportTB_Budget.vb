@@ -319,6 +319,7 @@ Public Class Trx_BatchImportTB_Budget
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default
