@@ -221,6 +221,7 @@ subExit:
                             Me.Enabled = True
                             Me.BringToFront()
                             Me.Refresh()
+                            gclsError.gf_ErrorHandler(ex)
                         Finally
                             ' The Finally block restores the cursor, indicator and form state on
                             ' success and on failure.

@@ -257,6 +257,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                             Me.Enabled = True
                             Me.BringToFront()
                             Me.Refresh()
+                            gclsError.gf_ErrorHandler(ex)
 
                         Finally
                             ' Finally restores the cursor, loading circle and form state whether

@@ -614,6 +614,7 @@ Public Class M_SmallBal_ExclList
                     Me.Enabled = True
                     Me.BringToFront()
                     Me.Refresh()
+                    gclsError.gf_ErrorHandler(ex)
 
                 Finally
                     'Set Mouse Icon to Default

@@ -103,6 +103,7 @@ Public Class Rpt_Compare_Rpt_Batch
 
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Windows.Forms.Cursors.Default 'Default reset

@@ -107,6 +107,7 @@ Public Class Rpt_Compare_VarRpt_Batch
                     End If
                 End With
             Catch ex As System.Exception
+                gclsError.gf_ErrorHandler(ex)
             Finally
                 Me.Cursor = Cursors.Default
                 Application.DoEvents()

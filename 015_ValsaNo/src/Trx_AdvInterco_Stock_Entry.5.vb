@@ -236,6 +236,7 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
             Me.Cursor = Cursors.Default
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

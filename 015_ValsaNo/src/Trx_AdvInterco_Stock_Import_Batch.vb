@@ -91,6 +91,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                         End If
                     End With
                 Catch ex As Exception
+                    gclsError.gf_ErrorHandler(ex)
                 Finally
                     Cursor = Cursors.Default
                     Application.DoEvents()

@@ -130,6 +130,7 @@ Public Class Trx_AdvInterco_Stock_SubGroupExport
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default

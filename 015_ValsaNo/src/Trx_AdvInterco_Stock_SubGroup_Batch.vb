@@ -100,6 +100,7 @@ Public Class Trx_AdvInterco_Stock_SubGroup_Batch
                     End If
                 End With
             Catch ex As Exception
+                gclsError.gf_ErrorHandler(ex)
             Finally
                 Me.Cursor = Cursors.Default
                 Application.DoEvents()

@@ -113,6 +113,7 @@ Public Class Trx_Automation_Interco_Offset
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default

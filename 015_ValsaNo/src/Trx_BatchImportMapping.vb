@@ -600,6 +600,7 @@ Public Class Trx_BatchImportMapping
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()

@@ -270,6 +270,7 @@ Public Class Trx_BatchImportTBAssociate
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Cursor = Cursors.Default
             Application.DoEvents()

@@ -618,6 +618,7 @@ Public Class Trx_CF_SubGroupAcqDisp
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
             Exit Sub
         Finally
             Me.Cursor = Cursors.Default

@@ -118,6 +118,7 @@ Public Class Trx_CF_SubGroupAcqDisp_Export
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()

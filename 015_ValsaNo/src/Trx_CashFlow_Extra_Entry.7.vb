@@ -52,6 +52,7 @@ Partial Public Class Trx_CashFlow_Extra_Entry
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
             Exit Sub
         Finally
             ' This also runs after the Exit Sub in the Catch, so the cursor and splash state are

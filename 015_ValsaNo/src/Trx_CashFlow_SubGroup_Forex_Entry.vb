@@ -847,6 +847,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()

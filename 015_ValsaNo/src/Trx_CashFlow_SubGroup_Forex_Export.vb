@@ -138,6 +138,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Export
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             ' Runs after success, validation failure or an exception, so the cursor, the loading
             ' circle and the enabled form are always restored.

@@ -83,6 +83,7 @@ Public Class Trx_Compare_COA_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default

@@ -149,6 +149,7 @@ Public Class Trx_Compare_DeleteCOA_Batch
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()

@@ -206,6 +206,7 @@ Public Class Trx_Compare_DeleteExpected_Batch
                 Me.Enabled = True
                 Me.BringToFront()
                 Me.Refresh()
+                gclsError.gf_ErrorHandler(ex)
             End Try
         Finally
             Me.Cursor = Cursors.Default

@@ -208,6 +208,7 @@ Public Class Trx_Compare_DeleteJr_Batch
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(Ex)
 
         Finally
             ' Runs on every path, including the early Exit Sub, so the cursor, loading indicator

@@ -245,6 +245,7 @@ Public Class Trx_Compare_DeleteTB_Batch
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             ' Finally also runs on the Exit Sub inside the loop, so the cursor and the enabled
             ' form are always restored.

@@ -118,6 +118,7 @@ Public Class Trx_Compare_Expected_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             '----------------------------------------------------------
             'End Progress Bar Thread

@@ -124,6 +124,7 @@ Public Class Trx_Compare_TB_Batch
                 'Reset object
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             System.Windows.Forms.Application.DoEvents()

@@ -278,6 +278,7 @@ Public Class Trx_EffectiveCOA
                     Me.Cursor = Cursors.Default
                     System.Windows.Forms.Application.DoEvents()
                     SplashFrom.LoadingCircle1.Active = False
+                    gclsError.gf_ErrorHandler(ex)
                 End Try
             End If
         End With

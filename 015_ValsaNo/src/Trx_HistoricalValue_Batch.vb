@@ -270,6 +270,7 @@ Public Class Trx_HistoricalValue_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default
@@ -368,6 +369,7 @@ Public Class Trx_HistoricalValue_Batch
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()

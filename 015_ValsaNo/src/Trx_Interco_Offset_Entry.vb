@@ -696,6 +696,7 @@ Public Class Trx_Interco_Offset_Entry
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Windows.Forms.Cursors.Default
             System.Windows.Forms.Application.DoEvents()

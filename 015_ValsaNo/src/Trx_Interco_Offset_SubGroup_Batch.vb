@@ -116,6 +116,7 @@ Public Class Trx_Interco_Offset_SubGroup_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Cursor = Cursors.Default
             Application.DoEvents()

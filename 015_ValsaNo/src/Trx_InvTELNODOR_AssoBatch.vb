@@ -418,6 +418,7 @@ Public Class Trx_InvTELNODOR_AssoBatch
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()

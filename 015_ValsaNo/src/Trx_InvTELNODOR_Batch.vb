@@ -437,6 +437,7 @@ Public Class Trx_InvTELNODOR_Batch
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()

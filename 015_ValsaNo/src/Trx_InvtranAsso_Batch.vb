@@ -442,6 +442,7 @@ Public Class Trx_InvtranAsso_Batch
                     End If
                 End With
             Catch ex As Exception
+                gclsError.gf_ErrorHandler(ex)
 
             Finally
                 Me.Cursor = Cursors.Default

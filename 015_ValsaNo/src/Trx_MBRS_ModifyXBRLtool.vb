@@ -81,6 +81,7 @@ Public Class Trx_MBRS_ModifyXBRLtool
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
             Return
         Finally
             ' Runs after the Return in Catch too, so the cursor, splash and enabled state are

@@ -282,6 +282,7 @@ Public Class Trx_RJE_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()
@@ -373,6 +374,7 @@ Public Class Trx_RJE_Batch
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(exp)
             Exit Sub
         Finally
             ' Finally runs after the Exit Sub in both Try and Catch, so the cursor, progress

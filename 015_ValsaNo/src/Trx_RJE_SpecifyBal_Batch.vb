@@ -105,6 +105,7 @@ Public Class Trx_RJE_SpecifyBal_Batch
             End With
    
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default

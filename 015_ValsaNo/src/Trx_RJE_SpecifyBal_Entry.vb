@@ -691,6 +691,7 @@ Public Class Trx_RJE_SpecifyBal_Entry
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             ' Runs on success or failure, so the form is always re-enabled and the loading circle
             ' stopped.

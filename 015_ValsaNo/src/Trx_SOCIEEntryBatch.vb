@@ -450,6 +450,7 @@ Public Class Trx_SOCIEEntryBatch
             End If
             clsClass = Nothing
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Cursor = Cursors.Default
             System.Windows.Forms.Application.DoEvents()

@@ -310,6 +310,7 @@ Public Class Trx_SmallBalEli_Batch
 
             pclsTrxSmallBalEliBatch = Nothing
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
             Me.Cursor = Cursors.Default
@@ -427,6 +428,7 @@ Public Class Trx_SmallBalEli_Batch
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
             Me.Cursor = Cursors.Default

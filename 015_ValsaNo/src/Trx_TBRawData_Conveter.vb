@@ -362,7 +362,8 @@ Public Class Trx_TBRawData_Conveter
                     End If
                 End If
             End With
-        Catch
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Cursor = Cursors.Default
             Application.DoEvents()
@@ -551,7 +552,7 @@ Public Class Trx_TBRawData_Conveter
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
-        Catch
+        Catch ex As Exception
             If (System.Threading.Thread.CurrentThread.ThreadState And System.Threading.ThreadState.AbortRequested) <> 0 Then
                 System.Threading.Thread.ResetAbort()
             End If
@@ -560,6 +561,7 @@ Public Class Trx_TBRawData_Conveter
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Cursor = Cursors.Default
             Application.DoEvents()

@@ -413,6 +413,7 @@ Public Class W_BatchAssociate_TBData
                 End If
 
             Catch ex As Exception
+                gclsError.gf_ErrorHandler(ex)
 
             Finally
                 Me.Cursor = Cursors.Default
@@ -483,6 +484,7 @@ Public Class W_BatchAssociate_TBData
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             dgvDetails.SetBack_UserChoose_first_VerticalScrollRowIndex_Display()
 

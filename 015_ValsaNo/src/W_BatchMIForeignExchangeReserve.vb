@@ -104,6 +104,7 @@ Public Class W_BatchMIForeignExchangeReserve
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default

@@ -113,6 +113,7 @@ Public Class W_BatchMinorityInterestShareofProfit
 
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             System.Windows.Forms.Application.DoEvents()

@@ -346,6 +346,7 @@ Public Class W_BatchOCI_AssociateForex
                         End If
 
                     Catch ex As Exception
+                        gclsError.gf_ErrorHandler(ex)
                     Finally
                         Me.Cursor = Cursors.Default
                         Application.DoEvents()

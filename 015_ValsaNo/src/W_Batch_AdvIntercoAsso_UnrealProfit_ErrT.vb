@@ -205,6 +205,7 @@ Public Class W_Batch_AdvIntercoAsso_UnrealProfit_ErrT
                 End If
             End If
         Catch ex As System.Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default
@@ -459,6 +460,7 @@ Public Class W_Batch_AdvIntercoAsso_UnrealProfit_ErrT
             Me.BringToFront()
             Me.Refresh()
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             dgvDetails.SetBack_UserChoose_first_VerticalScrollRowIndex_Display()
             Me.Cursor = Cursors.Default

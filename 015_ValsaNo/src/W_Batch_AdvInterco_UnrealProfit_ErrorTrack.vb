@@ -212,6 +212,7 @@ Public Class W_Batch_AdvInterco_UnrealProfit_ErrorTrack
                 End With
             Catch ex As Exception
                 objException = ex
+                gclsError.gf_ErrorHandler(ex)
             Finally
                 Me.Cursor = Cursors.Default
                 System.Windows.Forms.Application.DoEvents()

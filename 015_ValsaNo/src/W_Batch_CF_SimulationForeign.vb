@@ -125,6 +125,7 @@ Public Class W_Batch_CF_SimulationForeign
             ' Drops only the local reference; the field is kept.
             clsCFModule = Nothing
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default

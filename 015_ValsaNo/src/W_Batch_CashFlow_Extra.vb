@@ -154,6 +154,7 @@ Public Class W_Batch_CashFlow_Extra
 
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default

@@ -122,6 +122,7 @@ Public Class W_Batch_CashFlow_Simulation
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default

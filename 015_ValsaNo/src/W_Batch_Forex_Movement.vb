@@ -141,6 +141,7 @@ Public Class W_Batch_Forex_Movement
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default

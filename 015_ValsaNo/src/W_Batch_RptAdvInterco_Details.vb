@@ -136,6 +136,7 @@ Public Class W_Batch_RptAdvInterco_Details
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default

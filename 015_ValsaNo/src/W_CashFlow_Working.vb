@@ -83,6 +83,7 @@ Partial Public Class W_CashFlow_Working
                     Me.Enabled = True
                     Me.BringToFront()
                     Me.Refresh()
+                    gclsError.gf_ErrorHandler(ex)
                 Finally
 
                     ' Finally runs whether or not the export throws, so the cursor, the loading

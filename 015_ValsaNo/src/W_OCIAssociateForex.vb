@@ -170,6 +170,7 @@ Public Class W_OCIAssociateForex
             End If
             Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()
