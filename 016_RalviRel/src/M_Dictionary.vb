@@ -441,6 +441,7 @@ Public Class M_Dictionary
             Me.Cursor = Cursors.Default
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
     End Sub

@@ -217,6 +217,7 @@ Partial Public Class Rpt_Package_FS_Batch
                     End If
                 End With
             Catch ex As Exception
+                gclsError.gf_ErrorHandler(ex)
             Finally
                 Me.Cursor = Cursors.Default
                 ' Pending messages are processed before the loading circle is turned off.

@@ -104,6 +104,7 @@ Public Class Rpt_Package_GLTranx_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Cursor = Cursors.Default

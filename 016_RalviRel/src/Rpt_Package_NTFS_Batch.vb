@@ -107,6 +107,7 @@ Public Class Rpt_Package_NTFS_Batch
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Cursor = Cursors.Default
             Application.DoEvents()

@@ -103,6 +103,7 @@ Public Class Trx_CFTranDescExtend_Batch
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 

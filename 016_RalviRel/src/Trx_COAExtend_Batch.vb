@@ -108,6 +108,7 @@ Public Class Trx_COAExtend_Batch
                 pclsTrxCOAExtendBatch = Nothing
 
             Catch ex As Exception
+                gclsError.gf_ErrorHandler(ex)
 
             Finally
                 ' This stops the loading circle that the background thread started, even when a

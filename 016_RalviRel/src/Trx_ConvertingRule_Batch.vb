@@ -376,6 +376,7 @@ Public Class Trx_ConvertingRule_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
             Me.Cursor = Cursors.Default
@@ -479,6 +480,7 @@ Public Class Trx_ConvertingRule_Batch
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             Windows.Forms.Application.DoEvents()

@@ -82,6 +82,7 @@ Public Class Trx_FormatTB
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             System.Windows.Forms.Application.DoEvents()
@@ -542,6 +543,7 @@ Public Class Trx_FormatTB
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             System.Windows.Forms.Application.DoEvents()

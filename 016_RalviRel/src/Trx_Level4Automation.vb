@@ -90,6 +90,7 @@ Public Class Trx_Level4Automation
             Me.Cursor = Cursors.Default
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
     End Sub

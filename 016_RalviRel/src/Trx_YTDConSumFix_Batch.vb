@@ -81,6 +81,7 @@ Public Class Trx_YTDConSumFix_Batch
 
       Me.BringToFront()
       Me.Refresh()
+      gclsError.gf_ErrorHandler(ex)
 
     Finally
       Me.Cursor = Cursors.Default

@@ -219,6 +219,7 @@ Public Class W_COAMapping
             Me.Cursor = Cursors.Default
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
 
@@ -287,6 +288,7 @@ Public Class W_COAMapping
                 Me.Cursor = Cursors.Default
                 Application.DoEvents()
                 SplashFrom.LoadingCircle1.Active = False
+                gclsError.gf_ErrorHandler(ex)
             End Try
 
             ' The audit entry is written only after the export and copy succeed. If it fails, the
