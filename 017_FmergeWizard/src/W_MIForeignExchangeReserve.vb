@@ -290,6 +290,7 @@ Public Class W_MIForeignExchangeReserve
             End If
             System.Threading.Thread.Sleep(1000)
             SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
 

@@ -322,6 +322,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
                     Me.Enabled = True
                     Me.BringToFront()
                     Me.Refresh()
+                    gclsError.gf_ErrorHandler(ex)
                 Finally
                     ' Whether the export succeeded or threw, the cursor, loading circle and
                     ' enabled state are always restored here.
