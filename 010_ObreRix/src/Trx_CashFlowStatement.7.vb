@@ -66,7 +66,7 @@ Partial Public Class Trx_CashFlowStatement
                                 ' when clicked.
                                 If .gf_ExportCFReconciliation(strFolderName, cboGroup, cboEntity, cboSubCat, txtTBBegin, txtJournalEntries, txtPreAcqBegin, txtDisposalBegin, txtTotalBegin, txtTBEndPeriod, txtJournalEntriesEnd, txtEndPreAcq, txtDisposal, txtTotalEnd, txtReconciliationMovement, txtReconciliationTrf, txtReconciliationNonCash, txtReconciliationMIAcqDisp, txtTBForex, txtCashFlowForex, chkEditCFForexDifference, txtForexTotal, txtVariance, dgvCashFlowMovement, dgvTransferInOut, dgvNonCashIncome, dgvMIAcqDisp, cboPeriod, txtCashFlowSubGroupForex) = False Then
                                     ' Only a False return shows "ExportFail". An exception goes to
-                                    ' Catch, which shows no message.
+                                    ' Catch, which shows the error.
                                     Call gclsError.gf_ErrorHandler("ExportFail", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, False)
                                 End If
                             End If
@@ -90,6 +90,7 @@ Partial Public Class Trx_CashFlowStatement
                             Me.Enabled = True
                             Me.BringToFront()
                             Me.Refresh()
+                            gclsError.gf_ErrorHandler(ex)
                         Finally
                             ' Finally runs on every way out of Try. The cursor, loading circle,
                             ' Enabled state and z-order are restored even after an exception.
@@ -161,6 +162,7 @@ Partial Public Class Trx_CashFlowStatement
                             Me.Enabled = True
                             Me.BringToFront()
                             Me.Refresh()
+                            gclsError.gf_ErrorHandler(ex)
                         Finally
                             Me.Cursor = Cursors.Default
                             Application.DoEvents()
@@ -241,6 +243,7 @@ Partial Public Class Trx_CashFlowStatement
                             Me.Enabled = True
                             Me.BringToFront()
                             Me.Refresh()
+                            gclsError.gf_ErrorHandler(ex)
                         Finally
                             Me.Cursor = Cursors.Default
                             Application.DoEvents()
@@ -310,6 +313,7 @@ Partial Public Class Trx_CashFlowStatement
                             Me.Enabled = True
                             Me.BringToFront()
                             Me.Refresh()
+                            gclsError.gf_ErrorHandler(ex)
                         Finally
                             Me.Cursor = Cursors.Default
                             Application.DoEvents()
