@@ -37,6 +37,7 @@ Public Class M_NTFS_CategoryType
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         ' An empty code means no stored record is loaded on the form.
         sFinCategoryTypeCode = ""
+        iDeleteDirty = 0
 
         'clear data on form
         pclsMNotesCategoryType.gf_ClearForm(Me)
@@ -63,6 +64,7 @@ Public Class M_NTFS_CategoryType
                 .gf_ClearForm(Me)
 
                 sFinCategoryTypeCode = ""
+                iDeleteDirty = 0
                 mblnDirty = 0
                 tabInfomation.SelectTab("tabpSummary")
             End If
@@ -103,6 +105,7 @@ Public Class M_NTFS_CategoryType
             .gf_ClearForm(Me)
             .gf_IntializeForm(Me.dgvSummary)
             sFinCategoryTypeCode = ""
+            iDeleteDirty = 0
             txtMainCategoryCode.Focus()
             mblnDirty = 0
         End With
@@ -112,12 +115,14 @@ Public Class M_NTFS_CategoryType
         ' Set before asking so that tabpDetails_Leave, which can fire while the form closes, skips
         ' its own save prompt; it is cleared again below.
         iClickTime = 1
-        If FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             ' Yes routes through Save & Close, which closes only when the security and data checks
             ' pass.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = 0
         End If
-        mblnDirty = 0
         iClickTime = 0
     End Sub
 
@@ -189,11 +194,12 @@ Public Class M_NTFS_CategoryType
                 ' Reset after loading, since any text change sets the flag through
                 ' DataTextChanged.
                 mblnDirty = 0
-                ' The row index moves only after a successful load; an exception is swallowed and
+                ' The row index moves only after a successful load; an exception is reported and
                 ' leaves the position unchanged.
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -213,6 +219,7 @@ Public Class M_NTFS_CategoryType
                 iCurRow += 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -300,7 +307,7 @@ Public Class M_NTFS_CategoryType
         Else
             pclsMNotesCategoryType.gf_ClearForm(Me)
             pclsMNotesCategoryType.gf_IntializeForm(Me.dgvSummary)
+            mblnDirty = 0
         End If
-        mblnDirty = 1
     End Sub
 End Class

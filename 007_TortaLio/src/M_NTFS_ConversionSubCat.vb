@@ -201,6 +201,7 @@ Public Class M_NTFS_ConversionSubCat
         '   Initialize table primary key for saving.
         '-------------------------------------------------------------------------------
         Me.sFinSubCategoryCode = ""
+        Me.iDeleteDirty = 0
         Me.pclsMNTFSConversionSubCat.gf_ClearForm(Me)
         '-------------------------------------------------------------------------------
         '   Clear and disable the sub category lookup.
@@ -291,6 +292,7 @@ Public Class M_NTFS_ConversionSubCat
                 Me.pclsMNTFSConversionSubCat.gf_IntializeForm(Me.dgvSummary, Me.cboNTFSConversion, Me.cboMainCategory)
                 ' The key is cleared so that a later save cannot target the deleted record.
                 Me.sFinSubCategoryCode = ""
+                Me.iDeleteDirty = 0
                 Me.mblnDirty = clsData.Modified.No
                 Me.tabInfomation.SelectTab("tabpSummary")
             End If
@@ -394,6 +396,7 @@ Public Class M_NTFS_ConversionSubCat
         Me.pclsMNTFSConversionSubCat.gf_IntializeForm(Me.dgvSummary, Me.cboNTFSConversion, Me.cboMainCategory)
         ' The empty key makes the next save a new record.
         Me.sFinSubCategoryCode = ""
+        Me.iDeleteDirty = 0
         Me.cboNTFSConversion.Focus()
         ' This comes after the clears and the refill, whose text changes set mblnDirty to Yes.
         Me.mblnDirty = clsData.Modified.No
@@ -412,11 +415,13 @@ Public Class M_NTFS_ConversionSubCat
         '-------------------------------------------------------------------------------
         Me.iClickTime = 1
         ' This overload takes the form itself, unlike the one in tabpDetails_Leave. Only a Yes
-        ' answer saves; any other answer goes straight on.
-        If clsData.gf_CloseForm(Me, Me.mblnDirty) = DialogResult.Yes Then
+        ' answer saves; only a No answer drops the changes.
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, Me.mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            Me.mblnDirty = clsData.Modified.No
         End If
-        Me.mblnDirty = clsData.Modified.No
         Me.iClickTime = 0
     End Sub
 
@@ -612,8 +617,9 @@ Public Class M_NTFS_ConversionSubCat
                 Me.iCurRow = Me.iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             '-------------------------------------------------------------------------------
-            '   Any error during navigation is ignored.
+            '   Any error during navigation is reported.
             '-------------------------------------------------------------------------------
         End Try
     End Sub
@@ -637,11 +643,11 @@ Public Class M_NTFS_ConversionSubCat
                 Me.RetrieveFormData()
                 Me.mblnDirty = clsData.Modified.No
                 ' As in NavigateUp, the index moves only after a successful retrieve. Exceptions
-                ' are swallowed, so a failed read just leaves the form as it was.
+                ' are reported, so a failed read just leaves the form as it was.
                 Me.iCurRow = Me.iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -813,7 +819,7 @@ Public Class M_NTFS_ConversionSubCat
                 pclsMNTFSConversionSubCat.gf_IntializeForm(Me.dgvSummary, Me.cboNTFSConversion, Me.cboMainCategory)
                 pclsMNTFSConversionSubCat = Nothing
                 Me.iDeleteDirty = 0
-                Me.mblnDirty = clsData.Modified.Yes
+                Me.mblnDirty = clsData.Modified.No
 
             End If
         End If

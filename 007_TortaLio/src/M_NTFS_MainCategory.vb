@@ -84,6 +84,7 @@ Public Class M_NTFS_MainCategory
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinMainCategoryCode = ""
+        iDeleteDirty = 0
         pclsMNotesMainCategory.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         Call pf_ClearForm()
@@ -105,6 +106,7 @@ Public Class M_NTFS_MainCategory
                         pf_ClearForm()
 
                         sFinMainCategoryCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = False
 
                         tabInfomation.SelectTab("tabpSummary")
@@ -148,6 +150,7 @@ Public Class M_NTFS_MainCategory
                     ' Reloads the grid so the saved record appears in the summary.
                     .gf_IntializeForm(Me.dgvSummary, Me.cboType)
                     sFinMainCategoryCode = ""
+                    iDeleteDirty = 0
                     txtMainCategoryCode.Focus()
                     mblnDirty = False
                 End If
@@ -234,6 +237,7 @@ Public Class M_NTFS_MainCategory
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -249,6 +253,7 @@ Public Class M_NTFS_MainCategory
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -110,6 +110,7 @@ Public Class M_NTFS_SubGrExport_Nature
         'ClearForm
         pclsMNTFSSubGrExportNature.gf_ClearForm(Me)
         sFinCode = ""
+        iDeleteDirty = 0
 
         'InitilaizeForm
         bIsLoadForm = True
@@ -320,6 +321,7 @@ Public Class M_NTFS_SubGrExport_Nature
                     bIsLoadForm = True
                     pclsMNTFSSubGrExportNature.gf_IntializeForm(dgvSummary, cboTemplate, cboNTFSConversion, dgvDetails)
                     bIsLoadForm = False
+                    iDeleteDirty = 0
                     mblnDirty = Modified.No
                     ' After a delete the detail tab holds no record, so the summary is shown.
                     tabInfomation.SelectTab("tabpSummary")

@@ -265,6 +265,7 @@ Public Class Trx_NTFSV2_SubGrp_Comment
                         If .gf_DeleteRecord(sFinCode, 0, False, Me.Name) = True Then
                             ClearForm()
                             .gf_IntializeForm(dgvSummary, dgvDetails, cboGroup, lblPeriod, cboPeriod, cboTemplate)
+                            iDeleteDirty = 0
                             mblnDirty = clsData.Modified.UnSaved
                             Me.tabInfomation.SelectTab("tabpSummary")
                             cboGroup.Focus()
@@ -403,7 +404,7 @@ Public Class Trx_NTFSV2_SubGrp_Comment
                 iCurRow -= 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -419,7 +420,7 @@ Public Class Trx_NTFSV2_SubGrp_Comment
                 iCurRow += 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -504,7 +505,7 @@ Public Class Trx_NTFSV2_SubGrp_Comment
         Try
             pclsTrxNTFSV2SubGrpComment.gf_RetrieveRecord(sFinCode, cboGroup, cboPeriod, cboTemplate, txtCommentOne, txtCommentTwo)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

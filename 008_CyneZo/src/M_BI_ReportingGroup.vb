@@ -91,6 +91,7 @@ Public Class M_BI_ReportingGroup
                         If .gf_DeleteRecord(sFinCode, True, Me.Name) Then
                             ClearForm()
                             .gf_IntializeForm(dgvSummary)
+                            iDeleteDirty = 0
                             mblnDirty = clsData.Modified.NoAction
                             Me.tabInfomation.SelectTab("tabpSummary")
                             txtReportingGroupCode.Focus()
@@ -207,8 +208,8 @@ Public Class M_BI_ReportingGroup
                 Call tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 Call ClearForm()
+                mblnDirty = clsData.Modified.NoAction
             End If
-            mblnDirty = clsData.Modified.Dirty
         End If
     End Sub
 
@@ -279,6 +280,7 @@ Public Class M_BI_ReportingGroup
             mblnDirty = clsData.Modified.NoAction
             iCurRow = iCurRow - 1
         Catch Ex As Exception
+            gclsError.gf_ErrorHandler(Ex)
         End Try
     End Sub
 
@@ -291,6 +293,7 @@ Public Class M_BI_ReportingGroup
             mblnDirty = clsData.Modified.NoAction
             iCurRow = iCurRow + 1
         Catch Ex As Exception
+            gclsError.gf_ErrorHandler(Ex)
         End Try
 
     End Sub

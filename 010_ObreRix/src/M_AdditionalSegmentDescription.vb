@@ -8,6 +8,10 @@ Public Class M_AdditionalSegmentDescription
     Private iCurRow As Integer
     Private sFinSegmentInfoTranDescCode As String
 
+    Private Sub M_AdditionalSegmentDescription_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_AdditionalSegmentDescription_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strTableName As String = "M_SegmentInfo_TranDesc"
         pclsMAdditionalSegmentDescription.gf_SetMaxlength(Me, strTableName)
@@ -46,6 +50,7 @@ Public Class M_AdditionalSegmentDescription
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinSegmentInfoTranDescCode = ""
+        DeleteDirty = 0
         pclsMAdditionalSegmentDescription.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         txtCode.Focus()
@@ -86,6 +91,7 @@ Public Class M_AdditionalSegmentDescription
                             .gf_IntializeForm(dgvSummary, cboHeader, cboTypeOfAccount)
                             .gf_ClearForm(Me)
                             sFinSegmentInfoTranDescCode = ""
+                            DeleteDirty = 0
                             mblnDirty = False
                             tabInfomation.SelectTab("tabpSummary")
                         End If
@@ -119,6 +125,7 @@ Public Class M_AdditionalSegmentDescription
                         ' The key is blanked the same way the add handler does before a fresh
                         ' entry.
                         sFinSegmentInfoTranDescCode = ""
+                        DeleteDirty = 0
                         txtCode.Focus()
                     End If
                 End If
@@ -131,10 +138,12 @@ Public Class M_AdditionalSegmentDescription
         ' changes only once.
         ClickTime = 1
 
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = False
         End If
-        mblnDirty = False
         ClickTime = 0
     End Sub
 
@@ -188,12 +197,12 @@ Public Class M_AdditionalSegmentDescription
                 RetrieveFormData(sFinSegmentInfoTranDescCode)
                 ' Loading the row raises TextChanged, so the dirty flag is cleared after it.
                 mblnDirty = False
-                ' Any exception is swallowed, so iCurRow keeps its old value if reading the row or
+                ' Any exception is reported, so iCurRow keeps its old value if reading the row or
                 ' loading it fails.
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -207,7 +216,7 @@ Public Class M_AdditionalSegmentDescription
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -229,9 +238,8 @@ Public Class M_AdditionalSegmentDescription
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsMAdditionalSegmentDescription.gf_ClearForm(Me)
+                mblnDirty = 0
             End If
-            mblnDirty = 1
-
         End If
     End Sub
 

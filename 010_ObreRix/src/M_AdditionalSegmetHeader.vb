@@ -25,6 +25,10 @@ Public Class M_AdditionalSegmetHeader
     Private iCurRow As Integer
     Private sFinSegmentInfoHeaderCode As String
 
+    Private Sub M_AdditionalSegmetHeader_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_AdditionalSegmetHeader_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With pclsMAdditionalSegmetHeader
             .gf_SetMaxlength(Me, "M_SegmentInfo_Header", Nothing)
@@ -42,6 +46,7 @@ Public Class M_AdditionalSegmetHeader
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         ' An empty code makes the next save add a new record.
         sFinSegmentInfoHeaderCode = ""
+        DeleteDirty = Modified.No
         pclsMAdditionalSegmetHeader.gf_ClearForm(Me)
         Me.tabInfomation.SelectTab("tabpDetails")
         txtCode.Focus()
@@ -84,6 +89,7 @@ Public Class M_AdditionalSegmetHeader
                             .gf_IntializeForm(dgvSummary)
                             .gf_ClearForm(Me)
                             sFinSegmentInfoHeaderCode = ""
+                            DeleteDirty = Modified.No
                             mblnDirty = Modified.No
                             tabInfomation.SelectTab("tabpSummary")
                         End If
@@ -118,6 +124,7 @@ Public Class M_AdditionalSegmetHeader
                         mblnDirty = Modified.No
                         ' Clear the code after saving so the next save adds a new record.
                         sFinSegmentInfoHeaderCode = ""
+                        DeleteDirty = Modified.No
                         txtCode.Focus()
                     End If
                 End If
@@ -127,11 +134,13 @@ Public Class M_AdditionalSegmetHeader
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = vbYes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = vbYes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = vbNo Then
+            ' Cleared when the user declines saving, so the close goes ahead without asking again.
+            mblnDirty = Modified.No
         End If
-        ' Cleared whatever the user answered, so the close goes ahead without asking again.
-        mblnDirty = Modified.No
         ClickTime = 0
     End Sub
 
@@ -186,7 +195,7 @@ Public Class M_AdditionalSegmetHeader
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -199,7 +208,7 @@ Public Class M_AdditionalSegmetHeader
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -212,8 +221,8 @@ Public Class M_AdditionalSegmetHeader
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsMAdditionalSegmetHeader.gf_ClearForm(Me)
+                mblnDirty = Modified.No
             End If
-            mblnDirty = Modified.Yes
         End If
     End Sub
 

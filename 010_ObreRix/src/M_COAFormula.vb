@@ -18,6 +18,10 @@ Public Class M_COAFormula
     Private ClickTime As Integer
 #End Region
 
+    Private Sub M_COAFormula_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region " Form Events "
     Private Sub M_COAFormula_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pclsCOAFormula.gf_SetMaxlength(Me, "M_COAFormula", Nothing)
@@ -115,6 +119,7 @@ Public Class M_COAFormula
             pclsCOAFormula.gf_IntializeForm(dgvSummary, cboGroup, cboEntity, cboCOALevelOne)
             pclsCOAFormula.gf_ClearForm(Me)
             sFinCode = ""
+            DeleteDirty = 0
             mblnDirty = CType(0, clsData.Modified)
             tabInfomation.SelectTab("tabpSummary")
 
@@ -142,8 +147,8 @@ Public Class M_COAFormula
             pclsCOAFormula.gf_ClearForm(Me)
             sFinCode = ""
             cboEntity.Focus()
+            mblnDirty = CType(0, clsData.Modified)
         End If
-        mblnDirty = CType(0, clsData.Modified)
 
     End Sub
 
@@ -152,12 +157,14 @@ Public Class M_COAFormula
         ' ClickTime stays 1 for the whole close, including the nested save, and is cleared only
         ' afterwards.
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             ' Yes on the close prompt reuses Save and Close, which validates, saves and closes the
             ' form.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = CType(0, clsData.Modified)
         End If
-        mblnDirty = CType(0, clsData.Modified)
         ClickTime = 0
 
     End Sub
@@ -173,8 +180,8 @@ Public Class M_COAFormula
                 pclsCOAFormula.gf_IntializeForm(dgvSummary, cboGroup, cboEntity, cboCOALevelOne)
                 pclsCOAFormula.gf_ClearForm(Me)
                 sFinCode = ""
+                NavigateDown()
             End If
-            NavigateDown()
         Else
             NavigateDown()
         End If
@@ -190,8 +197,8 @@ Public Class M_COAFormula
                 pclsCOAFormula.gf_IntializeForm(dgvSummary, cboGroup, cboEntity, cboCOALevelOne)
                 pclsCOAFormula.gf_ClearForm(Me)
                 sFinCode = ""
+                NavigateUp()
             End If
-            NavigateUp()
         Else
             NavigateUp()
         End If
@@ -212,6 +219,11 @@ Public Class M_COAFormula
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            pclsCOAFormula.gf_ClearForm(Me)
+            sFinCode = ""
+            DeleteDirty = 0
+            mblnDirty = CType(0, clsData.Modified)
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -226,6 +238,11 @@ Public Class M_COAFormula
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            pclsCOAFormula.gf_ClearForm(Me)
+            sFinCode = ""
+            DeleteDirty = 0
+            mblnDirty = CType(0, clsData.Modified)
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region

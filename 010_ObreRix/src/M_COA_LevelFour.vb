@@ -19,6 +19,10 @@ Public Class M_COA_LevelFour
 
 #Region "Form Load Event"
 
+    Private Sub M_COA_LevelFour_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_COA_LevelFour_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         'Get Maximum Length
@@ -71,7 +75,7 @@ Public Class M_COA_LevelFour
             pclsCOA_LevelFour.gf_FilterAccountType(cboLevelOne, cboTypeOfAccount)
             cboTypeOfAccount.Enabled = True
             cboLevel3AccountCode.Enabled = True
-            If cboLevelOne.Text("COA_Level_Code") >= "60" And cboTypeOfAccount.Text("COA_Level_Code") <= "93" Then
+            If cboLevelOne.Text("COA_Level_Code") >= "60" And cboLevelOne.Text("COA_Level_Code") <= "93" Then
                 chk9Schedule.Visible = True
             ElseIf cboLevelOne.Text("COA_Level_Code") = "96" Then
                 chk9Schedule.Visible = True
@@ -198,6 +202,7 @@ Public Class M_COA_LevelFour
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        DeleteDirty = 0
         sFinCOACopyCode = ""
 
         pclsCOA_LevelFour.gf_ClearForm(Me)
@@ -221,6 +226,7 @@ Public Class M_COA_LevelFour
                     pclsCOA_LevelFour.gf_ClearForm(Me)
                     sFinCode = ""
                     sFinCOACopyCode = ""
+                    DeleteDirty = 0
                     mblnDirty = Modified.No
                     tabInfomation.SelectTab("tabpSummary")
                 Else
@@ -272,8 +278,9 @@ Public Class M_COA_LevelFour
         Select Case clsData.gf_CloseForm(Me, mblnDirty)
             Case DialogResult.Yes
                 tlbBsForm_ToolBarbtnSaveNClose_Click()
+            Case DialogResult.No
+                mblnDirty = Modified.No
         End Select
-        mblnDirty = Modified.No
         ' This is reset so later tab changes prompt again.
         ClickTime = 0
     End Sub
@@ -364,7 +371,12 @@ Public Class M_COA_LevelFour
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            pclsCOA_LevelFour.gf_ClearForm(Me)
+            sFinCode = ""
+            sFinCOACopyCode = ""
+            DeleteDirty = 0
+            mblnDirty = Modified.No
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -379,7 +391,12 @@ Public Class M_COA_LevelFour
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            pclsCOA_LevelFour.gf_ClearForm(Me)
+            sFinCode = ""
+            sFinCOACopyCode = ""
+            DeleteDirty = 0
+            mblnDirty = Modified.No
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -598,8 +615,8 @@ Public Class M_COA_LevelFour
                     tlbBsForm_ToolBarbtnSaveNNew_Click()
                 Case Else
                     pclsCOA_LevelFour.gf_ClearForm(Me)
+                    mblnDirty = Modified.No
             End Select
-            mblnDirty = Modified.Yes
         End If
     End Sub
 

@@ -21,6 +21,10 @@ Public Class M_COA_LevelThree
 
 #Region "Form Control Methods"
 
+    Private Sub M_COA_LevelThree_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_COA_LevelThree_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Set textboxes max length
         pclsCOALevelThree.gf_SetMaxlength(Me, "M_COA_LevelThree")
@@ -73,6 +77,7 @@ Public Class M_COA_LevelThree
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         'new button
         sFinCode = ""
+        DeleteDirty = 0
         sFinCopyCode = ""
         pclsCOALevelThree.gf_ClearForm(Me)
         Me.tabInfomation.SelectTab("tabpDetails")
@@ -103,6 +108,7 @@ Public Class M_COA_LevelThree
                         sFinCopyCode = ""
                         sCOALevelTwoCode = ""
                         sFinCOALevelTwoCode = "0"
+                        DeleteDirty = 0
                         mblnDirty = 0
                         Me.tabInfomation.SelectTab("tabpSummary")
 
@@ -141,6 +147,7 @@ Public Class M_COA_LevelThree
                     pclsCOALevelThree.gf_ClearForm(Me)
                     Me.txtAccountCode.Focus()
                     sFinCode = ""
+                    DeleteDirty = 0
 
                     If sFinCopyCode <> "" Then
                         ' When saving a copy, the source record is reloaded and only the account
@@ -164,13 +171,15 @@ Public Class M_COA_LevelThree
         'close button code
         ClickTime = 1
 
-        If gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
 
             ' The form closes only if security and validation pass inside the save routine.
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = 0
         End If
 
-        mblnDirty = 0
         ClickTime = 0
 
     End Sub
@@ -237,6 +246,7 @@ Public Class M_COA_LevelThree
                     ' save does not overwrite the source.
                     sFinCopyCode = sFinCode
                     sFinCode = ""
+                    DeleteDirty = 0
                     Me.txtAccountCode.Text = ""
                     mblnDirty = 0
                     Me.txtAccountCode.Focus()
@@ -326,6 +336,14 @@ Public Class M_COA_LevelThree
             End If
 
         Catch excError As Exception
+            pclsCOALevelThree.gf_ClearForm(Me)
+            sFinCode = ""
+            sFinCopyCode = ""
+            sCOALevelTwoCode = ""
+            sFinCOALevelTwoCode = "0"
+            DeleteDirty = 0
+            mblnDirty = 0
+            gclsError.gf_ErrorHandler(excError)
 
         End Try
 
@@ -348,6 +366,14 @@ Public Class M_COA_LevelThree
             End If
 
         Catch excError As Exception
+            pclsCOALevelThree.gf_ClearForm(Me)
+            sFinCode = ""
+            sFinCopyCode = ""
+            sCOALevelTwoCode = ""
+            sFinCOALevelTwoCode = "0"
+            DeleteDirty = 0
+            mblnDirty = 0
+            gclsError.gf_ErrorHandler(excError)
 
         End Try
 
@@ -381,9 +407,8 @@ Public Class M_COA_LevelThree
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsCOALevelThree.gf_ClearForm(Me)
+                mblnDirty = 0
             End If
-            mblnDirty = 1
-
         End If
 
     End Sub

@@ -10,6 +10,10 @@ Public Class M_COA_LevelTwo
     Private gclsError As New clsError
     Private ClickTime As Integer
 
+    Private Sub M_COA_LevelTwo_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_COA_LevelTwo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.pclsCOALevelTwo.gf_SetMaxlength(Me, "M_COA_LevelTwo", Nothing)
         Me.pclsCOALevelTwo.gf_IntializeForm(Me.dgvSummary, Me.cboLevel1AccountCode, Me.txtAccountCode)
@@ -51,6 +55,7 @@ Public Class M_COA_LevelTwo
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         Me.sFinCode = ""
+        Me.DeleteDirty = 0
         ' Clearing the boxes raises TextChanged, which marks the form dirty, so the flag is reset
         ' after the clear.
         Me.pclsCOALevelTwo.gf_ClearForm(Me)
@@ -69,6 +74,7 @@ Public Class M_COA_LevelTwo
                         .gf_IntializeForm(Me.dgvSummary, Me.cboLevel1AccountCode, Me.txtAccountCode)
                         .gf_ClearForm(Me)
                         Me.sFinCode = ""
+                        Me.DeleteDirty = 0
                         mblnDirty = clsData.Modified.NOTDIRTY
                         Me.tabInfomation.SelectTab("tabpSummary")
                     Else
@@ -102,6 +108,7 @@ Public Class M_COA_LevelTwo
                     .gf_IntializeForm(Me.dgvSummary, Me.cboLevel1AccountCode, Me.txtAccountCode)
                     .gf_ClearForm(Me)
                     Me.sFinCode = ""
+                    Me.DeleteDirty = 0
                     Me.cboLevel1AccountCode.Focus()
                     mblnDirty = clsData.Modified.NOTDIRTY
                 End If
@@ -113,10 +120,12 @@ Public Class M_COA_LevelTwo
         ' While this is 1, tabpDetails_Leave returns at once, so the user is not asked a second
         ' time about unsaved changes while closing.
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgCloseResult As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, Me.mblnDirty)
+        If dlgCloseResult = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgCloseResult = Windows.Forms.DialogResult.No Then
+            mblnDirty = clsData.Modified.NOTDIRTY
         End If
-        mblnDirty = clsData.Modified.NOTDIRTY
         ClickTime = 0
     End Sub
 
@@ -217,6 +226,7 @@ Public Class M_COA_LevelTwo
                 Me.iCurRow = Me.iCurRow - 1
             End If
         Catch ex As Exception
+            ClearFailedRecord(ex)
         End Try
     End Sub
 
@@ -230,7 +240,20 @@ Public Class M_COA_LevelTwo
                 Me.iCurRow = Me.iCurRow + 1
             End If
         Catch ex As Exception
+            ClearFailedRecord(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A record that failed to load is not kept half filled under its key: the form is cleared
+    ''' as on the summary tab and the error is shown.
+    ''' </summary>
+    Private Sub ClearFailedRecord(ByVal ex As Exception)
+        Me.pclsCOALevelTwo.gf_ClearForm(Me)
+        Me.sFinCode = ""
+        Me.DeleteDirty = 0
+        mblnDirty = clsData.Modified.NOTDIRTY
+        Me.gclsError.gf_ErrorHandler(ex)
     End Sub
 
     Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
@@ -256,8 +279,8 @@ Public Class M_COA_LevelTwo
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 Me.pclsCOALevelTwo.gf_ClearForm(Me)
+                mblnDirty = clsData.Modified.NOTDIRTY
             End If
-            mblnDirty = clsData.Modified.DIRTY
             Exit Sub
         End If
     End Sub

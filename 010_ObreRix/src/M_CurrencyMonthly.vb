@@ -10,6 +10,10 @@ Public Class M_CurrencyMonthly
     Public mblnDirty = clsData.Modified.No
     Private blnIntialize As Boolean
 
+    Private Sub M_CurrencyMonthly_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_CurrencyMonthly_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pclsCurrencyMonthly.gf_IntializeForm(Me.cboPeriod, Me.lblPeriod)
         pclsCurrencyMonthly.gf_IntializeForm(Me.dgvCurrency, Me.cboPeriod)
@@ -72,6 +76,7 @@ Public Class M_CurrencyMonthly
     End Sub
 
     Private Sub chkAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAll.CheckedChanged
+        blnIntialize = True
         If Me.chkAll.Checked Then
             pclsCurrencyMonthly.gf_IntializeForm(Me.dgvCurrency, Me.cboPeriod, "all")
         Else
@@ -82,6 +87,7 @@ Public Class M_CurrencyMonthly
         Else
             Me.chkAll.Text = "Show All"
         End If
+        blnIntialize = False
     End Sub
 
     ''' <summary>

@@ -8,6 +8,10 @@ Public Class M_DCF_TranxDesc
     Dim iDeleteDirty, iClickTime, iCurRow As Integer
     Dim sFinCode As String
 
+    Private Sub M_DCF_TranxDesc_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_DCF_TranxDesc_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With pclsMDCFTranxDesc
             .gf_SetMaxlength(Me, Me.Name)
@@ -74,6 +78,7 @@ Public Class M_DCF_TranxDesc
                 Call .gf_IntializeForm(dgvSummary)
                 Call .gf_ClearForm(Me)
                 sFinCode = ""
+                iDeleteDirty = clsData.Modified.No
                 mblnDirty = clsData.Modified.No
                 Me.tabInfomation.SelectTab("tabpSummary")
             End If
@@ -123,11 +128,13 @@ Public Class M_DCF_TranxDesc
         ' below.
         iClickTime = 1
 
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            ' Cleared only when the user chose not to save, so those changes are not asked about again.
+            mblnDirty = clsData.Modified.No
         End If
-        ' Cleared whatever the answer, so the user is not asked about the same changes again.
-        mblnDirty = clsData.Modified.No
         iClickTime = 0
     End Sub
 
@@ -188,10 +195,11 @@ Public Class M_DCF_TranxDesc
                 RetrieveFormData()
                 mblnDirty = clsData.Modified.No
                 ' iCurRow moves only after the lookup succeeds. An exception from the grid is
-                ' swallowed and leaves the position unchanged.
+                ' reported and leaves the position unchanged.
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -205,6 +213,7 @@ Public Class M_DCF_TranxDesc
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -225,9 +234,8 @@ Public Class M_DCF_TranxDesc
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsMDCFTranxDesc.gf_ClearForm(Me)
+                mblnDirty = clsData.Modified.No
             End If
-
-            mblnDirty = clsData.Modified.Yes
         End If
     End Sub
 

@@ -6,7 +6,6 @@ Public Class M_FinancialYearSelection
     Dim sFiscalYear As String
     Dim sFiscalPeriod As String
     Dim sFiscalQuarter As String
-    Dim sForm As New mdiMain
     Dim CheckExistingChild As Integer = 0
     Dim UserGroup As String
     Dim GroupName As String
@@ -26,7 +25,7 @@ Public Class M_FinancialYearSelection
 
     Private Sub dgCoSelection_CellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvFinYearSelection.CellClick
         Try
-            If e.RowIndex >= 0 Then
+            If e IsNot Nothing AndAlso e.RowIndex >= 0 Then
                 ' Read by column position: column 0 holds the year code and column 1 the fiscal
                 ' year.
                 sFinYearCode = dgvFinYearSelection.CurrentRow.Cells(0).Value
@@ -56,7 +55,7 @@ Public Class M_FinancialYearSelection
                 End With
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -66,7 +65,7 @@ Public Class M_FinancialYearSelection
 
     Private Sub dgvFinPeriodSelection_CellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvFinPeriodSelection.CellClick
         Try
-            If e.RowIndex >= 0 Then
+            If e IsNot Nothing AndAlso e.RowIndex >= 0 Then
                 With dgvFinPeriodSelection
                     ' These column names must match the grid's columns exactly, including the
                     ' spelling of Fin_Quater_Code.
@@ -78,7 +77,7 @@ Public Class M_FinancialYearSelection
                 gf_ShowMenu()
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -145,6 +144,7 @@ Public Class M_FinancialYearSelection
             End With
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            gclsError.gf_ErrorHandler(ex)
         Finally
             mdiMain.Cursor = Cursors.Default
             Application.DoEvents()

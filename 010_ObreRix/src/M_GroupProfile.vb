@@ -21,6 +21,10 @@ Public Class M_GroupProfile
 
 #Region " Events "
 
+    Private Sub M_GroupProfile_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_GroupProfile_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With pclsGroupProfile
             .gf_SetMaxlength(Me, "M_GroupProfile", Nothing)
@@ -101,7 +105,7 @@ Public Class M_GroupProfile
 
     ''' <summary>
     ''' Order of steps: user security, field validation, network check, mark system setting 2, save,
-    ''' clear the mark, restart. The mark is cleared only when the save returns True.
+    ''' clear the mark, restart. The mark is cleared either way; the restart happens only when the save returns True.
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
         With pclsGroupProfile
@@ -148,6 +152,8 @@ Public Class M_GroupProfile
                                 ' On success the whole application restarts rather than just
                                 ' closing this form.
                                 Application.Restart()
+                            Else
+                                .gs_UpdateM_SystemSetting(False, 2)
                             End If
                         End If
                     End If
@@ -163,8 +169,8 @@ Public Class M_GroupProfile
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         Else
             Me.Close()
+            mblnDirty = 0
         End If
-        mblnDirty = 0
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click
@@ -191,6 +197,7 @@ Public Class M_GroupProfile
                             mblnDirty = 0
                         End If
                     End If
+                    frmPasswordVerification.Dispose()
                 End If
             End If
         End With

@@ -9,6 +9,10 @@ Public Class M_GroupProfile_CFProfDiscOps
     Private bCellIsChange As Boolean = False
     Private fMdiForm As New mdiMain
 
+    Private Sub M_GroupProfile_CFProfDiscOps_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_GroupProfile_CFProfDiscOps_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         pclsGroupProfileCFProfDiscOps.gf_IntializeForm(txtGroupName, dgvDetails)
         ' Reset only after gf_IntializeForm, because filling the grid fires CellValueChanged,
@@ -72,9 +76,7 @@ Public Class M_GroupProfile_CFProfDiscOps
         With Me.dgvDetails
             If bIsLoadForm = False Then
                 If .SelectedCells.Item(0).ColumnIndex = 0 Or .SelectedCells.Item(0).ColumnIndex = 1 Then
-                    If (.SelectedCells(0).Value <> "" Or .SelectedCells(0).Value <> "") Then
-                        bCellIsChange = True
-                    End If
+                    bCellIsChange = True
                 End If
 
             End If
@@ -106,8 +108,8 @@ Public Class M_GroupProfile_CFProfDiscOps
             ' before closing.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         Else
+            mblnDirty = 0
             Me.Close()
         End If
-        mblnDirty = 0
     End Sub
 End Class

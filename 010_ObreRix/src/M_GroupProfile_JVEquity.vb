@@ -11,6 +11,10 @@ Public Class M_GroupProfile_JVEquity
 
 #Region "Event"
 
+    Private Sub M_GroupProfile_JVEquity_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region " Form Event"
     Private Sub M_GroupProfile_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With pclsGroupProfileJVEquity
@@ -101,9 +105,8 @@ Public Class M_GroupProfile_JVEquity
             ' Any answer other than Yes closes the form without saving.
             Case Else
                 Me.Close()
+                mblnDirty = clsData.Modified.No
         End Select
-
-        mblnDirty = clsData.Modified.No
     End Sub
 #End Region
 

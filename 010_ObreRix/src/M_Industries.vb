@@ -29,6 +29,10 @@ Public Class M_Industries
 
 #Region "Form Level Events"
 
+    Private Sub M_Industries_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_Industry_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'Sets maximum length of each field according to database
@@ -59,6 +63,7 @@ Public Class M_Industries
 
         'Clears field key
         sFinCode = ""
+        DeleteDirty = 0
 
         ' The form is cleared before the modified flag is reset below, so the reset takes effect
         ' last.
@@ -92,6 +97,7 @@ Public Class M_Industries
                         .gf_ClearForm(Me)
                         'Sets primary code to nothing
                         sFinCode = ""
+                        DeleteDirty = 0
                     Else
                         pclsError.gf_ErrorHandler("IndustryInUsed", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         ' Leaves the record and the modified flag in place and stays on the
@@ -149,6 +155,7 @@ Public Class M_Industries
 
                     'Sets primary code to nothing
                     sFinCode = ""
+                    DeleteDirty = 0
 
                     'Sets focus to the input field
                     txtIndustryCode.Focus()
@@ -171,12 +178,14 @@ Public Class M_Industries
         ' prompt when focus leaves the details tab during closing.
         ClickTime = 1
         'Closes form
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim iResult As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If iResult = Windows.Forms.DialogResult.Yes Then
             'Saves data input
             Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf iResult = Windows.Forms.DialogResult.No Then
+            ' Cleared only when the changes are discarded; Cancel or a failed save keeps them.
+            mblnDirty = 0
         End If
-        ' Cleared whatever the user answered, so nothing prompts again while the form closes.
-        mblnDirty = 0
         ' Lets tabpDetails_Leave prompt again.
         ClickTime = 0
     End Sub
@@ -248,16 +257,18 @@ Public Class M_Industries
         Try
             ' At the first row (iCurRow 0) nothing happens.
             If iCurRow > 0 Then
-                sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
-                RetrieveFormData(sFinCode)
+                Dim sRowCode As String = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
+                RetrieveFormData(sRowCode)
+                sFinCode = sRowCode
                 ' Reset after loading, because setting the text boxes fires DataTextChanged, which
                 ' marks the form modified.
                 mblnDirty = 0
-                ' The row index moves only after the load succeeds; any exception is swallowed and
+                ' The row index moves only after the load succeeds; any exception is reported and
                 ' leaves the current row unchanged.
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            pclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -267,12 +278,14 @@ Public Class M_Industries
             ' Last valid index is Count - 1: with 5 rows, iCurRow 4 is the last row and nothing
             ' happens.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
-                sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
-                RetrieveFormData(sFinCode)
+                Dim sRowCode As String = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
+                RetrieveFormData(sRowCode)
+                sFinCode = sRowCode
                 mblnDirty = 0
                 iCurRow += 1
             End If
         Catch ex As Exception
+            pclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -359,8 +372,8 @@ Public Class M_Industries
             Else
                 'Clears form
                 pclsIndustry.gf_ClearForm(Me)
+                mblnDirty = 0
             End If
-            mblnDirty = 1
         End If
 
     End Sub

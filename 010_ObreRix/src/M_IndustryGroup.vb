@@ -13,8 +13,8 @@ Public Class M_IndustryGroup
     ''' </summary>
     Dim mblnDirty As clsData.Modified
     ''' <summary>
-    ''' Only a record opened from the summary grid sets this to 1, and returning to the first tab
-    ''' resets it to 0. Its value is passed to the delete confirmation.
+    ''' Only a record opened from the summary grid sets this to 1; returning to the first tab, Add,
+    ''' a delete and Save and New reset it to 0. Its value is passed to the delete confirmation.
     ''' </summary>
     Dim DeleteDirty As Integer
     ''' <summary>
@@ -28,6 +28,10 @@ Public Class M_IndustryGroup
     ''' prompt, since the user has already been asked.
     ''' </summary>
     Dim ClickTime As Integer
+
+    Private Sub M_IndustryGroup_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
 
     Private Sub M_IndustryGroup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         With pclsIndustryGroup
@@ -47,6 +51,7 @@ Public Class M_IndustryGroup
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        DeleteDirty = 0
         ClearForm()
         tabInfomation.SelectTab("tabpDetails")
         txtIndustryGroupCode.Focus()
@@ -63,6 +68,7 @@ Public Class M_IndustryGroup
                         .gf_IntializeForm(dgvSummary, dgvSelectIndustry, txtIndustryGroupCode)
                         ClearForm()
                         sFinCode = ""
+                        DeleteDirty = 0
                     Else
                         gclsError.gf_ErrorHandler("IndustrySubGroupInUsed", vbOKOnly, vbCritical, False)
                         Exit Sub
@@ -95,6 +101,7 @@ Public Class M_IndustryGroup
                     .gf_IntializeForm(dgvSummary, dgvSelectIndustry, txtIndustryGroupCode)
                     ClearForm()
                     sFinCode = ""
+                    DeleteDirty = 0
                     txtIndustryGroupCode.Focus()
                     mblnDirty = 0
                 End If
@@ -105,10 +112,12 @@ Public Class M_IndustryGroup
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ClickTime = 1
         ' Yes saves and closes, but the close only happens when validation passes.
-        If clsData.gf_CloseForm(Me, mblnDirty) = vbYes Then
+        Dim iResult As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If iResult = vbYes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf iResult = vbNo Then
+            mblnDirty = 0
         End If
-        mblnDirty = 0
         ClickTime = 0
     End Sub
 
@@ -150,31 +159,47 @@ Public Class M_IndustryGroup
     End Sub
 
     Private Sub NavigateUp()
+        Dim sNewCode As String
 
         Try
-            ' On the first row nothing happens. Any error during retrieval is swallowed, and
-            ' iCurRow is left unchanged.
+            ' On the first row nothing happens. Any error during retrieval is reported, the
+            ' current record is shown again, and iCurRow is left unchanged.
             If (iCurRow > 0) Then
-                sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
-                RetrieveFormData(sFinCode)
+                sNewCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
+                RetrieveFormData(sNewCode)
+                sFinCode = sNewCode
                 mblnDirty = 0
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            Try
+                RetrieveFormData(sFinCode)
+                mblnDirty = 0
+            Catch
+            End Try
         End Try
     End Sub
 
     Private Sub NavigateDown()
+        Dim sNewCode As String
 
         Try
             ' The upper bound is the last index. With 5 rows, index 4 does not move.
             If (iCurRow < dgvSummary.dgvData.Rows.Count - 1) Then
-                sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
-                RetrieveFormData(sFinCode)
+                sNewCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
+                RetrieveFormData(sNewCode)
+                sFinCode = sNewCode
                 mblnDirty = 0
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            Try
+                RetrieveFormData(sFinCode)
+                mblnDirty = 0
+            Catch
+            End Try
         End Try
     End Sub
 
@@ -280,8 +305,8 @@ Public Class M_IndustryGroup
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 ClearForm()
+                mblnDirty = 0
             End If
-            mblnDirty = 1
         End If
     End Sub
 

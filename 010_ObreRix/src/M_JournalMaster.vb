@@ -20,6 +20,10 @@ Public Class M_JournalMaster
 
 #Region "Form Events"
 
+    Private Sub M_JournalMaster_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_JournalMaster_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pclsJournalMaster.gf_SetMaxlength(Me, "M_JournalMaster", Nothing)
         pclsJournalMaster.gf_IntializeForm(Me.dgvSummary, Me.cboJournalType, Me.txtPrefix, Me.txtRunningNo)
@@ -54,6 +58,7 @@ Public Class M_JournalMaster
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        DeleteDirty = 0
         pclsJournalMaster.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         cboJournalType.Focus()
@@ -123,6 +128,7 @@ Public Class M_JournalMaster
                     .gf_IntializeForm(Me.dgvSummary, Me.cboJournalType, Me.txtPrefix, Me.txtRunningNo)
                     .gf_ClearForm(Me)
                     sFinCode = ""
+                    DeleteDirty = 0
                     cboJournalType.Focus()
                     mblnDirty = clsData.Modified.No
                 End If
@@ -134,12 +140,13 @@ Public Class M_JournalMaster
         ' Flag tells tabpDetails_Leave to skip its own prompt while the close prompt is handled
         ' here.
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim iResult As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If iResult = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf iResult = DialogResult.No Then
+            ' Cleared only when the changes are discarded; Cancel or a failed save keeps them.
+            mblnDirty = clsData.Modified.No
         End If
-        ' Cleared whatever the user answered, so the same changes are not asked about a second
-        ' time.
-        mblnDirty = clsData.Modified.No
         ClickTime = 0
     End Sub
 
@@ -226,6 +233,11 @@ Public Class M_JournalMaster
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            pclsJournalMaster.gf_ClearForm(Me)
+            sFinCode = ""
+            DeleteDirty = 0
+            mblnDirty = clsData.Modified.No
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -238,12 +250,17 @@ Public Class M_JournalMaster
                 RetrieveFormData(sFinCode)
                 DeleteDirty = 1
                 mblnDirty = clsData.Modified.No
-                ' Moved only after the row loaded; an exception is swallowed and leaves the
+                ' Moved only after the row loaded; an exception clears the form and leaves the
                 ' position unchanged.
                 iCurRow += 1
             End If
 
         Catch ex As Exception
+            pclsJournalMaster.gf_ClearForm(Me)
+            sFinCode = ""
+            DeleteDirty = 0
+            mblnDirty = clsData.Modified.No
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -272,8 +289,8 @@ Public Class M_JournalMaster
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsJournalMaster.gf_ClearForm(Me)
+                mblnDirty = clsData.Modified.No
             End If
-            mblnDirty = clsData.Modified.Yes
         End If
     End Sub
 

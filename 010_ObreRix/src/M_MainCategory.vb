@@ -8,6 +8,10 @@ Public Class M_MainCategory
     Private fMdiForm As New mdiMain
     Dim ClickTime As Integer
 
+    Private Sub M_MainCategory_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_MainCategory_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         With pclsMainCategory
             .gf_SetMaxlength(Me, "M_CashFlow_MainCategory", Nothing)
@@ -27,6 +31,7 @@ Public Class M_MainCategory
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinMainCategoryCode = ""
+        DeleteDirty = 0
         Call pclsMainCategory.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         txtMainCategoryCode.Focus()
@@ -45,6 +50,7 @@ Public Class M_MainCategory
                         Call .gf_IntializeForm(dgvSummary)
                         Call .gf_ClearForm(Me)
                         sFinMainCategoryCode = ""
+                        DeleteDirty = 0
                         mblnDirty = FMergeBusiness.clsData.Modified.NotModify
                         tabInfomation.SelectTab("tabpSummary")
                     End If
@@ -76,6 +82,7 @@ Public Class M_MainCategory
                     Call .gf_IntializeForm(dgvSummary)
                     Call .gf_ClearForm(Me)
                     sFinMainCategoryCode = ""
+                    DeleteDirty = 0
                     txtMainCategoryCode.Focus()
                     mblnDirty = FMergeBusiness.clsData.Modified.NotModify
                 End If
@@ -85,12 +92,14 @@ Public Class M_MainCategory
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ClickTime = 1
-        If FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
-            ' This saves only if security and validation pass. Otherwise the form stays open,
-            ' although the dirty flag is still cleared below.
+        Dim dlgClose As Windows.Forms.DialogResult = FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
+            ' This saves only if security and validation pass. Otherwise the form stays open
+            ' with its changes still marked.
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = FMergeBusiness.clsData.Modified.NotModify
         End If
-        mblnDirty = FMergeBusiness.clsData.Modified.NotModify
         ClickTime = 0
     End Sub
 
@@ -146,12 +155,13 @@ Public Class M_MainCategory
                 ' Setting the text boxes raises DataTextChanged, which marks the form modified, so
                 ' the flag is reset after loading.
                 mblnDirty = FMergeBusiness.clsData.Modified.NotModify
-                ' iCurRow moves only after the load succeeds. Any exception is swallowed and
+                ' iCurRow moves only after the load succeeds. Any exception is reported and
                 ' leaves the position unchanged, but sFinMainCategoryCode may already hold the new
                 ' code.
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -165,6 +175,7 @@ Public Class M_MainCategory
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -219,8 +230,8 @@ Public Class M_MainCategory
             Call tlbBsForm_ToolBarbtnSaveNNew_Click()
         Else
             Call pclsMainCategory.gf_ClearForm(Me)
+            mblnDirty = FMergeBusiness.clsData.Modified.NotModify
         End If
-        mblnDirty = FMergeBusiness.clsData.Modified.Modify
     End Sub
 
 End Class

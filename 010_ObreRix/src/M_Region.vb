@@ -22,6 +22,10 @@ Public Class M_Region
 
 #Region "Form Events"
 
+    Private Sub M_Region_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region "M_Region_Load()"
     Private Sub M_Region_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With pclsRegion
@@ -51,6 +55,7 @@ Public Class M_Region
 
         ' An empty code makes the next save a new record rather than an update.
         sFinCode = "" '--- A0132 ----
+        DeleteDirty = 0
         tabInfomation.SelectTab("tabpDetails") ' - 1
         txtRegionCode.Focus()                  ' - 2
 
@@ -80,6 +85,7 @@ Public Class M_Region
                         .gf_IntializeForm(Me.dgvSummary, Me.dgvSelectIndustry, Me.txtRegionCode, Me.chkShowAll, IIf(rbtnCustLocation.Checked = True, "CL", "CA"), IIf(rbtnSCustLoc.Checked = True, "CL", "CA"))
                         ClearForm()
                         sFinCode = ""
+                        DeleteDirty = 0
                     Else
                         gclsError.gf_ErrorHandler("RegionInUsed", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                         Exit Sub
@@ -122,6 +128,7 @@ Public Class M_Region
                     ' This resets to new-record mode, so the next save inserts rather than
                     ' overwriting the region just saved.
                     sFinCode = ""
+                    DeleteDirty = 0
                     txtRegionCode.Focus()
                     mblnDirty = Modified.No
                 End If
@@ -135,8 +142,9 @@ Public Class M_Region
         ' ClickTime = 1 stops tabpDetails_Leave from asking about unsaved changes a second time
         ' while closing.
         ClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = Modified.No
+        Dim iResult As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If iResult = Windows.Forms.DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
+        If iResult = Windows.Forms.DialogResult.No Then mblnDirty = Modified.No
         ClickTime = 0
     End Sub
 #End Region
@@ -238,11 +246,11 @@ Public Class M_Region
             ' Keeps the grid position that NavigateUp and NavigateDown step from.
             iCurRow = dgvSummary.dgvData.CurrentRow.Index
             sFinCode = dgvSummary.dgvData.CurrentRow.Cells(0).Value
+            ' DeleteDirty is passed to gf_DeleteInfo. It is 1 after a record is opened and 0 after
+            ' returning to the summary tab, Add, a delete, Save and New or a failed load.
+            DeleteDirty = 1
             RetrieveFormData(sFinCode)
             txtRegionCode.Focus()
-            ' DeleteDirty is passed to gf_DeleteInfo. It is 1 after a record is opened and 0 after
-            ' returning to the summary tab.
-            DeleteDirty = 1
             mblnDirty = Modified.No
         End If
 
@@ -282,7 +290,10 @@ Public Class M_Region
             Call pf_RetrieveRegionDetails()
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            ClearForm()
+            Me.sFinCode = ""
+            DeleteDirty = 0
         End Try
     End Sub
 
@@ -318,8 +329,9 @@ Public Class M_Region
         DirtyFlag = gf_CloseForm(mblnDirty)
         If DirtyFlag = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNNew_Click()
+        Else
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.Yes
 
     End Sub
 
@@ -369,7 +381,10 @@ Public Class M_Region
             ' Sorting ascending puts unticked rows (False) before ticked rows (True).
             dgvSelectIndustry.Sort(dgvSelectIndustry.Columns("Select"), ListSortDirection.Ascending)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            ClearForm()
+            sFinCode = ""
+            DeleteDirty = 0
         End Try
     End Sub
 

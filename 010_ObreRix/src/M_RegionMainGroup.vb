@@ -17,7 +17,7 @@ Public Class M_RegionMainGroup
     Private mblnDirty As Modified
     ''' <summary>
     ''' Set to 1 once a record is opened from the summary and back to 0 on return to the summary
-    ''' tab. It is passed to gf_DeleteInfo.
+    ''' tab, Add, a delete or Save and New. It is passed to gf_DeleteInfo.
     ''' </summary>
     Private DeleteDirty As Integer
     Private iCurRow As Integer
@@ -29,6 +29,10 @@ Public Class M_RegionMainGroup
     Private ClickTime As Integer
 
 #Region "Control Event"
+
+    Private Sub M_RegionMainGroup_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
 
     Private Sub M_RegionMainGroup_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '   Call subclass to set maxlength of textbox
@@ -56,6 +60,7 @@ Public Class M_RegionMainGroup
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         '   Track the current row for future reference
         sFinCode = ""
+        DeleteDirty = 0
         '   Application focus shift to detail tab
         tabInfomation.SelectTab("tabpDetails")
         '   Shift cursor to 1st control
@@ -85,12 +90,12 @@ Public Class M_RegionMainGroup
         iCurRow = dgvSummary.dgvData.CurrentRow.Index
         ' Cell 0 of the summary row holds the main region code used as the record key.
         sFinCode = CType(dgvSummary.dgvData.CurrentRow.Cells(0).Value, String)
+        '   Set DeleteDirty (a failed load sets it back to 0)
+        DeleteDirty = 1
         '   Retrieve record based on selection
         Call RetrieveFormData(sFinCode)
         '   Shift cursor to 1st control
         txtRegionCode.Focus()
-        '   Set DeleteDirty
-        DeleteDirty = 1
 
         '   Set mblnDirty as 0 to indicate no action or change has taken place
         mblnDirty = 0
@@ -120,6 +125,7 @@ Public Class M_RegionMainGroup
                         Call ClearForm()
                         '   Reset sFinCode to null
                         sFinCode = ""
+                        DeleteDirty = 0
                         '   Set mblnDirty as 0 to indicate no action or change has taken place
                         mblnDirty = 0
                         '   Application focus shift to summary tab
@@ -167,6 +173,7 @@ Public Class M_RegionMainGroup
                     Call ClearForm()
                     '   Initialize primary field
                     sFinCode = ""
+                    DeleteDirty = 0
                     '   Application focus shift to first textbox
                     txtRegionCode.Focus()
                     '   Set mblnDirty as 0 to indicate no action or change has taken place
@@ -185,9 +192,10 @@ Public Class M_RegionMainGroup
                 ' A Yes answer saves through Save&Close, which closes only when rights and
                 ' validation pass.
                 tlbBsForm_ToolBarbtnSaveNClose_Click()
+            Case DialogResult.No
+                '   Set mblnDirty as 0 to indicate the changes were discarded
+                mblnDirty = 0
         End Select
-        '   Set mblnDirty as 0 to indicate no action or change has taken place
-        mblnDirty = 0
         ClickTime = 0
     End Sub
 
@@ -333,7 +341,10 @@ Public Class M_RegionMainGroup
             Call pf_RetrieveRegionDetails()
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            ClearForm()
+            Me.sFinCode = ""
+            DeleteDirty = 0
         End Try
     End Sub
 
@@ -384,8 +395,9 @@ Public Class M_RegionMainGroup
             ' pass.
             If gf_CloseForm(mblnDirty) = DialogResult.Yes Then
                 Call tlbBsForm_ToolBarbtnSaveNNew_Click()
+            Else
+                mblnDirty = 0
             End If
-            mblnDirty = 1
         End If
     End Sub
 
@@ -420,7 +432,10 @@ Public Class M_RegionMainGroup
             ' ones.
             dgvSelectRegion.Sort(dgvSelectRegion.Columns("Select"), System.ComponentModel.ListSortDirection.Ascending)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            ClearForm()
+            sFinCode = ""
+            DeleteDirty = 0
         End Try
     End Sub
 

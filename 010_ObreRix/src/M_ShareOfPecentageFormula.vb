@@ -18,6 +18,10 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
     Private blnFormLoad As Boolean = False
 #End Region
 
+    Private Sub M_ShareOfPecentageFormula_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region " Form Events "
     Private Sub M_ShareOfPecentageFormula_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         With pclsMShareOfPercentageFormula
@@ -232,10 +236,12 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
         ' Raised for the whole close so that tabpDetails_Leave skips its prompt, and lowered again
         ' if the form stays open.
         ClickTime = 1
-        If clsData.gf_CloseForm(CType(Me, System.Windows.Forms.Form), mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(CType(Me, System.Windows.Forms.Form), mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = CType(0, FMergeBusiness.clsData.Modified)
         End If
-        mblnDirty = CType(0, FMergeBusiness.clsData.Modified)
         ClickTime = 0
     End Sub
 
@@ -279,7 +285,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
     End Sub
 
     Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
-        mdiMain.ErrorProvider.Clear()
+        fMdiForm.ErrorProvider.Clear()
         ' ClickTime is 1 while the form is closing. This stops the save prompt on leaving the tab
         ' from appearing again after the close prompt.
         If ClickTime = 1 Then Return
@@ -293,12 +299,11 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
                 Else
                     .gf_ClearForm(Me)
                     .gf_IntializeForm(dgvSummary, cboEntity, cboInvCo, cboEntityBetween)
-                    mblnDirty = CType(0, clsData.Modified)
                     ClearForm()
+                    mblnDirty = CType(0, clsData.Modified)
                     DeleteDirty = 0
                 End If
             End With
-            mblnDirty = CType(1, clsData.Modified)
         End If
     End Sub
 
@@ -493,7 +498,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
     ''' </summary>
     Private Sub RtxtFormula_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles RtxtFormula.KeyPress
         If Char.IsDigit(e.KeyChar) = False Then
-            If e.KeyChar = "." Or e.KeyChar = gc_strMinus Or e.KeyChar = gc_strPlus Or e.KeyChar = "*" Or e.KeyChar = "/" Or e.KeyChar = "(" Or e.KeyChar = ")" Then
+            If e.KeyChar = "." Or e.KeyChar = gc_strMinus Or e.KeyChar = gc_strPlus Or e.KeyChar = "*" Or e.KeyChar = "/" Or e.KeyChar = "(" Or e.KeyChar = ")" Or e.KeyChar = ControlChars.Back Then
                 e.Handled = False
             Else
                 e.Handled = True
@@ -576,6 +581,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
         frmShareOfFormulaDetail = New M_ShareOfFormulaDetail
         loadScheduleForm()
         frmShareOfFormulaDetail.ShowDialog()
+        frmShareOfFormulaDetail.Dispose()
     End Sub
 
     Private Sub loadScheduleForm()

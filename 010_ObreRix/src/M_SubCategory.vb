@@ -11,6 +11,10 @@ Public Class M_SubCategory
     Dim fMdiForm As New mdiMain
     Dim ClickTime As Integer
 
+    Private Sub M_SubCategory_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_SubCategory_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         With pclsSubCategory
             ' Field maximum lengths are taken from the M_CashFlow_SubCategory table.
@@ -70,6 +74,7 @@ Public Class M_SubCategory
         ' Both keys are cleared so that save and delete no longer refer to the record opened
         ' earlier.
         sFinSubCategoryCode = ""
+        DeleteDirty = 0
         sFinMainCategoryCode = ""
         pclsSubCategory.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
@@ -116,6 +121,7 @@ Public Class M_SubCategory
                         .gf_IntializeForm(Me.dgvSummary, cboMainCategory)
                         .gf_ClearForm(Me)
                         sFinSubCategoryCode = ""
+                        DeleteDirty = 0
                         sFinMainCategoryCode = ""
                         mblnDirty = clsData.Modified.Clean
                         tabInfomation.SelectTab("tabpSummary")
@@ -145,6 +151,7 @@ Public Class M_SubCategory
                     .gf_IntializeForm(Me.dgvSummary, cboMainCategory)
                     .gf_ClearForm(Me)
                     sFinSubCategoryCode = ""
+                    DeleteDirty = 0
                     sFinMainCategoryCode = ""
                     txtSubCategoryCode.Focus()
                     mblnDirty = clsData.Modified.Clean
@@ -157,12 +164,13 @@ Public Class M_SubCategory
         ' While ClickTime is 1, tabpDetails_Leave returns at once, so closing does not prompt a
         ' second time.
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgResult As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgResult = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgResult = Windows.Forms.DialogResult.No Then
+            ' Only No drops the edits; Cancel or a failed save keeps the next prompt.
+            mblnDirty = clsData.Modified.Clean
         End If
-        ' The form is marked clean whatever the user answered, so nothing prompts again after
-        ' closing.
-        mblnDirty = clsData.Modified.Clean
         ClickTime = 0
     End Sub
 
@@ -208,28 +216,34 @@ Public Class M_SubCategory
     Private Sub NavigateUp()
         Try
             ' iCurRow only changes after the neighbouring row has loaded. Any exception is
-            ' swallowed, so the position stays where it was.
+            ' reported, and the position stays where it was.
             If iCurRow > 0 Then
-                sFinSubCategoryCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_SubCategoryCode").Value
-                sFinMainCategoryCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_MainCategoryCode").Value
-                RetrieveFormData(sFinSubCategoryCode, sFinMainCategoryCode)
+                Dim sNextSub As String = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_SubCategoryCode").Value
+                Dim sNextMain As String = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_MainCategoryCode").Value
+                RetrieveFormData(sNextSub, sNextMain)
+                sFinSubCategoryCode = sNextSub
+                sFinMainCategoryCode = sNextMain
                 mblnDirty = clsData.Modified.Clean
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
         Try
             ' The last grid row has no next row, so the form stays put there.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
-                sFinSubCategoryCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_SubCategoryCode").Value
-                sFinMainCategoryCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_MainCategoryCode").Value
-                RetrieveFormData(sFinSubCategoryCode, sFinMainCategoryCode)
+                Dim sNextSub As String = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_SubCategoryCode").Value
+                Dim sNextMain As String = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_MainCategoryCode").Value
+                RetrieveFormData(sNextSub, sNextMain)
+                sFinSubCategoryCode = sNextSub
+                sFinMainCategoryCode = sNextMain
                 mblnDirty = clsData.Modified.Clean
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     ''' <summary>
@@ -293,8 +307,8 @@ Public Class M_SubCategory
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 Call pclsSubCategory.gf_ClearForm(Me)
+                mblnDirty = clsData.Modified.Clean
             End If
-            mblnDirty = clsData.Modified.Dirty
         End If
     End Sub
 End Class

@@ -21,6 +21,10 @@ Public Class M_User
 
 #Region "User Form Validation"
 
+    Private Sub M_User_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub M_User_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim pintUsergroupId As Integer
         ' Set form properties
@@ -98,8 +102,9 @@ Public Class M_User
         Dim result As DialogResult = gf_CloseForm(Me, mblnDirty)
         If result = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf result = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.None
         End If
-        mblnDirty = Modified.None
         ClickTime = 0
     End Sub
 

@@ -21,6 +21,10 @@ Public Class M_UserGroup
 
 #End Region
 
+    Private Sub M_UserGroup_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region "Form Event"
     Private Sub M_UserGroup_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         With pclsUserGroup
@@ -82,12 +86,14 @@ Public Class M_UserGroup
         ' While this is 1, tabpDetails_Leave skips its own save prompt, so the close prompt is the
         ' only one shown.
         ClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgResult As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgResult = Windows.Forms.DialogResult.Yes Then
             ' Save & Close closes the form only if validation passes.
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgResult = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.No
         End If
 
-        mblnDirty = Modified.No
         ClickTime = 0
     End Sub
 
@@ -144,6 +150,11 @@ Public Class M_UserGroup
     Private Sub tabInfomation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabInfomation.SelectedIndexChanged   'Click Tab Control
         ' Index 0 is the summary tab.
         If tabInfomation.SelectedIndex = 0 Then
+            ' Unsaved edits that failed to save keep the details tab open.
+            If mblnDirty = Modified.Yes Then
+                tabInfomation.SelectTab("tabpDetails")
+                Exit Sub
+            End If
             sGroupID = ""
             ClearForm()
             pclsUserGroup.gf_IntializeForm(dgvSummary, dgCompany)
@@ -162,8 +173,9 @@ Public Class M_UserGroup
             If gf_CloseForm(mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 ' Uses the Save & New path, so a confirmed save keeps the form open.
                 Call tlbBsForm_ToolBarbtnSaveNNew_Click()
+            Else
+                mblnDirty = Modified.No
             End If
-            mblnDirty = Modified.No
         End If
     End Sub
 

@@ -11,6 +11,10 @@ Public Class Rpt_InconsistentCOAMap
     Private bIsFromLoad As Boolean = True
     Private fMdiForm As New mdiMain
 
+    Private Sub Rpt_InconsistentCOAMap_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ''' <summary>
     ''' Exceptions are swallowed so that a failed save never stops the form from closing. Only the
     ''' entity and the four check boxes are saved, not the years or periods.
@@ -42,7 +46,8 @@ Public Class Rpt_InconsistentCOAMap
 
 
         Catch ex As Exception
-
+            bIsFromLoad = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub Rpt_InconsistentCOAMap_Shown(sender As Object, e As EventArgs) Handles Me.Shown
@@ -103,6 +108,7 @@ Public Class Rpt_InconsistentCOAMap
         Try
             pclsRptJournalTransaction_BYCOA.gf_InitializePeriodLookUp(cboYearLookUp, cboPeriodLookUp, bIsFrom, bIsFromLoad, pclsRptInconsistentCOAMap.pgTransactionYearType, pclsRptInconsistentCOAMap.sFirstYearCode)
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub cboFromPeriod_DataCompleteBinding(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboFromPeriod.DataCompleteBinding
@@ -174,6 +180,9 @@ Public Class Rpt_InconsistentCOAMap
             End With
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            Application.DoEvents()
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

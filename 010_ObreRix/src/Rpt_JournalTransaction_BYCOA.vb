@@ -12,6 +12,10 @@ Public Class Rpt_JournalTransaction_BYCOA
     ''' </summary>
     Dim fMdiForm As New mdiMain
 
+    Private Sub Rpt_JournalTransaction_BYCOA_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_JournalTransaction_BYCOA_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
 
@@ -43,7 +47,8 @@ Public Class Rpt_JournalTransaction_BYCOA
             Call clsRptFormSetting.FormLoad_PreviousFormSetting(Me, Me.Name, False)
             bIsFromLoad = False
         Catch ex As Exception
-
+            bIsFromLoad = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -128,7 +133,7 @@ Public Class Rpt_JournalTransaction_BYCOA
         Try
             pclsRptJournalTransaction_BYCOA.gf_InitializePeriodLookUp(cboYearLookUp, cboPeriodLookUp, bIsFrom, bIsFromLoad, pclsRptJournalTransaction_BYCOA.pgTransactionYearType, pclsRptJournalTransaction_BYCOA.sFirstYearCode)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -240,6 +245,8 @@ Public Class Rpt_JournalTransaction_BYCOA
             End With
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

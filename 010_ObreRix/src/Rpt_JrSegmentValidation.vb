@@ -10,6 +10,10 @@ Public Class Rpt_JrSegmentValidation
     Dim sConsoleDefaultDir As String = ""
     Dim currentAssemblyFullName As String = ""
 
+    Private Sub Rpt_JrSegmentValidation_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_JrSegmentValidation_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         currentAssemblyFullName = System.Reflection.Assembly.GetExecutingAssembly.GetName.Name
 
@@ -68,7 +72,9 @@ Public Class Rpt_JrSegmentValidation
             Application.DoEvents()
 
         Catch ex As Exception
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             mdiMain.Cursor = Cursors.Default
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

@@ -25,6 +25,9 @@ Public Class Rpt_Reports_Associates_TB
         Catch ex As Exception
         End Try
     End Sub
+    Private Sub Rpt_Reports_Associates_TB_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
     Private Sub Rpt_Reports_Associates_TB_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             pclsTrialBalance.gf_IntializeForm(cboFromPeriod, cboToPeriod, cboEntity, Nothing, chkRemoveZero, lblFromPeriod, lblToPeriod)
@@ -36,6 +39,7 @@ Public Class Rpt_Reports_Associates_TB
             ' Runs last so saved filters replace the defaults set above.
             FormLoad_PreviousFormSetting(Me, Me.Name, False)
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub Rpt_Reports_Associates_TB_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
@@ -146,6 +150,8 @@ Public Class Rpt_Reports_Associates_TB
             End With
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then Call CloseSplashForm()
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub Close_Click() Handles tlbBsForm.ToolBarbtnClose_Click

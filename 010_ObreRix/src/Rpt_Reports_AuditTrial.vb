@@ -17,6 +17,10 @@ Public Class Rpt_Reports_AuditTrial
         End Try
     End Sub
 
+    Private Sub Rpt_Reports_AuditTrial_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_AuditTrial_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         pclsRptAuditTrial.gf_IntializeForm(cboUser, cboFormDesc, dtpStartDate)
@@ -103,7 +107,9 @@ Public Class Rpt_Reports_AuditTrial
             mdiMain.Cursor = Cursors.Default
             Application.DoEvents()
         Catch ex As Exception
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             mdiMain.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

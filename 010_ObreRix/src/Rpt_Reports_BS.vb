@@ -26,7 +26,7 @@ Public Class Rpt_Reports_BS
             Dim Errorcode As Integer = 0
             mdiMain.Cursor = Cursors.WaitCursor
             With pclsBalanceSheet
-                If .gf_Validate(mdiMain.ErrorProvider, Me.cboFromPeriod, Me.cboGroup, Me.cboEntity, Me.cboLevel, dgReportList, Errorcode) = True Then
+                If .gf_Validate(fMdiForm.ErrorProvider, Me.cboFromPeriod, Me.cboGroup, Me.cboEntity, Me.cboLevel, dgReportList, Errorcode) = True Then
                     With ThreadFormLoading
                         .Priority = ThreadPriority.Highest
                         .IsBackground = True
@@ -72,8 +72,10 @@ Public Class Rpt_Reports_BS
             'para process: end
             System.Windows.Forms.Application.DoEvents()
         Catch ex As Exception
-            ' The cursor is restored on failure too; the exception itself is discarded.
+            ' The cursor is restored and the loading circle stopped on failure too, and the error is shown.
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -100,15 +102,19 @@ Public Class Rpt_Reports_BS
 
     End Sub
 
+    Private Sub Rpt_Reports_BS_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_BS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' A failure during setup is swallowed, so the form can open with lookups left unfilled.
+        ' A failure during setup is shown.
         Try
             pclsBalanceSheet.gf_IntializeForm(cboFromPeriod, cboGroup, cboEntity, chkRemoveZero, chkShowDetail, cboLevel, lblFromPeriod)
             pclsBalanceSheet.gf_IntializeForm(dgReportList)
             pclsProfitLoss.gf_IntializeForm(cboDetails)
             gf_initializeCheckBox(chkSaveUponClosing)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -45,6 +45,8 @@ Public Class Rpt_Reports_BSYearRange
             System.Windows.Forms.Application.DoEvents()
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
@@ -66,6 +68,10 @@ Public Class Rpt_Reports_BSYearRange
         End Try
     End Sub
 
+    Private Sub Rpt_Reports_BSYearRange_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_BSYearRange_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             pclsRptReportsBSYearRange.gf_IntializeForm(cboGroup, cboEntity, cboFromYear, cboToYear, cboLevel, lblReportingPeriod, lblReportingPeriodLatestYr)
@@ -85,6 +91,7 @@ Public Class Rpt_Reports_BSYearRange
             Me.cboDetails.Enabled = False
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub

@@ -56,6 +56,8 @@ Public Class Rpt_Reports_IS
             End If
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -75,6 +77,10 @@ Public Class Rpt_Reports_IS
         End If
     End Sub
 
+    Private Sub Rpt_Reports_IS_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Public Overridable Sub Rpt_Reports_IS_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             pclsProfitLoss.gf_IntializeForm(cboFromPeriod, cboGroup, cboEntity, chkRemoveZero, chkShowDetail, cboLevel, lblFromPeriod)
@@ -88,6 +94,7 @@ Public Class Rpt_Reports_IS
 
             clsRptFormSetting.gf_initializeCheckBox(chkSaveUponClosing)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -161,6 +168,8 @@ Public Class Rpt_Reports_IS
             clsExtended.gf_retrieveLookUpPeriod(cboFromPeriod, lblFromPeriod.Text)
             cboFromPeriod.Focus()
             rdCommonEvent()
+            chkCompare.Checked = False
+            chkCompare.Enabled = False
             If rdAnalysis.Name = "rdAnalysisQuarterly" Then
                 chkCompare.Checked = True
                 chkCompare.Enabled = False

@@ -68,6 +68,8 @@ Public Class Rpt_Reports_ISYearRange
             End With
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -90,6 +92,10 @@ Public Class Rpt_Reports_ISYearRange
         Catch ex As Exception
             'do nothing
         End Try
+    End Sub
+
+    Private Sub Rpt_Reports_ISYearRange_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
     End Sub
 
     Public Overridable Sub Rpt_Reports_ISYearRange_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -130,7 +136,7 @@ Public Class Rpt_Reports_ISYearRange
             clsRptFormSetting.gf_initializeCheckBox(chkSaveUponClosing)
 
         Catch ex As Exception
-            'do nothing
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

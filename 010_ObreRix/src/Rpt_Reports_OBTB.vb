@@ -23,6 +23,9 @@ Public Class Rpt_Reports_OBTB
         End Try
 
     End Sub
+    Private Sub Rpt_Reports_OBTB_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
     Private Sub Rpt_Reports_OBTB_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pclsOBTrialBalance.gf_IntializeForm(cboEntity)
         pclsProfitLoss.gf_IntializeForm(cboLevel)
@@ -84,6 +87,8 @@ Public Class Rpt_Reports_OBTB
         Catch ex As Exception
             ' Restores the cursor so a failed report does not leave the wait cursor showing.
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub Close_Click() Handles tlbBsForm.ToolBarbtnClose_Click

@@ -33,6 +33,10 @@ Public Class Rpt_Reports_Segment
         End Try
     End Sub
 
+    Private Sub Rpt_Reports_Segment_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_Segment_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim pclsLookUp As New DrateTix.FMerge_LookUp
         With pclsProfitLoss
@@ -40,6 +44,7 @@ Public Class Rpt_Reports_Segment
             .gf_IntializeForm(dgReportList, "Segment")
             .gf_IntializeForm(cboLevel)
         End With
+        pclsLookUp.Dispose()
 
         FMergeBusiness.clsRptFormSetting.gf_initializeCheckBox(chkSaveUponClosing)
     End Sub
@@ -275,8 +280,12 @@ Public Class Rpt_Reports_Segment
                 End If
             End With
         Catch ex As Exception
-            ' A failure during validation or report building only resets the cursor here.
+            ' A failure during validation or report building resets the cursor, stops the loading
+            ' circle and shows the error.
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            System.Windows.Forms.Application.DoEvents()
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub

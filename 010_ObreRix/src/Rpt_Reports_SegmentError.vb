@@ -39,6 +39,10 @@ Public Class Rpt_Reports_SegmentError
         End Try
     End Sub
 
+    Private Sub Rpt_Reports_SegmentError_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     '================================================================
     'Purpose: Initialize the form and control properties
     '================================================================
@@ -304,6 +308,10 @@ Public Class Rpt_Reports_SegmentError
             End If
         Catch ex As Exception
             ObreRix.mdiMain.Cursor = Cursors.Default
+            System.Windows.Forms.Application.DoEvents()
+            If globalModule.SplashFrom IsNot Nothing Then globalModule.SplashFrom.LoadingCircle1.Active = False
+            System.Windows.Forms.Application.DoEvents()
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

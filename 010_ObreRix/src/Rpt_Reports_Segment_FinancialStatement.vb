@@ -36,6 +36,9 @@ Public Class Rpt_Reports_Segment_FinancialStatement
             ' do nothing
         End Try
     End Sub
+    Private Sub Rpt_Reports_Segment_FinancialStatement_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
 #End Region
 
 #Region "Form Control"
@@ -49,6 +52,7 @@ Public Class Rpt_Reports_Segment_FinancialStatement
             .gf_IntializeForm(cboLevel)
             .gf_IntializeForm(cboSegmentation, rdIndustries, rdLocation, rdAssets)
         End With
+        clsLookup.Dispose()
         Call gf_initializeCheckBox(Me.chkSaveUponClosing)
     End Sub
 
@@ -280,8 +284,10 @@ Public Class Rpt_Reports_Segment_FinancialStatement
                 End If
             End With
         Catch ex As Exception
-            ' On an error only the cursor is reset.
+            ' On an error the cursor is reset, the loading circle turned off and the error shown.
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

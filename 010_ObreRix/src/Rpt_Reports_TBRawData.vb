@@ -18,6 +18,9 @@ Public Class Rpt_Reports_TBRawData
 
         End Try
     End Sub
+    Private Sub Rpt_Reports_TBRawData_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
     Private Sub Rpt_Reports_TBRawData_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Call pclsRptTBRawData.gf_IntializeForm(cboFromPeriod, cboToPeriod, cboEntity, lblFromPeriod, lblToPeriod, cboLevel)
@@ -107,8 +110,12 @@ Public Class Rpt_Reports_TBRawData
                 ' close splash screen end
             End If
         Catch ex As Exception
-            ' Restores the cursor when validation or report generation throws. No error is shown.
+            ' Restores the cursor and stops the splash when validation or report generation throws,
+            ' then shows the error.
             mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            Call Application.DoEvents()
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub

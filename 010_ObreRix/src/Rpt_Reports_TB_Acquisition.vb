@@ -15,6 +15,10 @@ Public Class Rpt_Reports_TB_Acquisition
 
     End Sub
 
+    Private Sub Rpt_Reports_TB_Acquisition_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Reports_TB_Acquisition_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         ' If the user's group may not view this form, it closes as soon as it is shown.
@@ -75,6 +79,11 @@ Public Class Rpt_Reports_TB_Acquisition
             End If
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If globalModule.SplashFrom IsNot Nothing Then
+                globalModule.SplashFrom.LoadingCircle1.Active = False
+                Application.DoEvents()
+            End If
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub

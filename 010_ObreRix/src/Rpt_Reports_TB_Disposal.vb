@@ -7,6 +7,9 @@ Public Class Rpt_Reports_TB_Disposal
         Call pclsTrialBalanceDis.gf_DisposalTBInitialize(Me.cboEntity, Me.cboSelection)
 
     End Sub
+    Private Sub Rpt_Reports_TB_Disposal_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
     Private Sub Rpt_Reports_TB_Disposal_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim blnAllowAccess As Boolean
 
@@ -77,6 +80,11 @@ Public Class Rpt_Reports_TB_Disposal
 
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
+            If globalModule.SplashFrom IsNot Nothing Then
+                globalModule.SplashFrom.LoadingCircle1.Active = False
+                System.Windows.Forms.Application.DoEvents()
+            End If
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub

@@ -11,6 +11,10 @@ Public Class Rpt_Secondary_Segment
 
 
 
+    Private Sub Rpt_Secondary_Segment_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Rpt_Secondary_Segment_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             ' Any failure while saving is ignored, so closing still goes ahead.
@@ -42,7 +46,7 @@ Public Class Rpt_Secondary_Segment
             'Apply setting to controls ex. SplitContainer
             clsRptFormSetting.FormLoad_PreviousFormSetting(Me, Me.Name, False)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

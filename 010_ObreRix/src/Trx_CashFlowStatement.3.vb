@@ -382,7 +382,9 @@ Partial Public Class Trx_CashFlowStatement
                 End If
             End With
         Catch ex As Exception
-
+            mdiMain.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -391,6 +393,7 @@ Partial Public Class Trx_CashFlowStatement
 
         ' This is cleared so the form no longer refers to a previously opened record.
         sFinCode = ""
+        DeleteDirty = 0
 
         ' Change tracking is suppressed while the form is cleared and set up again.
         bIsLoadForm = True

@@ -21,6 +21,10 @@ Public Class Trx_CashFlow_Template
     Private lFilter As String
     Private dtTable As DataTable
 
+    Private Sub Trx_CashFlow_Template_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
 #Region " Form "
     Private Sub Trx_CashFlow_Template_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         intClickTime = 1
@@ -363,9 +367,9 @@ Public Class Trx_CashFlow_Template
                 End If
                 With pclsCashFlowStatement
                     .gf_TotalDebitCredit(Me.dgvTransferInOut, Me.txtTransferTotal)
-                    ' SelectedCells(0) is read again after the total, so the description is
-                    ' refreshed for the selected column, not e.ColumnIndex.
-                    .gf_GetChartOfAccDesc(Me.dgvTransferInOut, Me.dgvTransferInOut.SelectedCells(0).ColumnIndex)
+                    ' The description is refreshed after the total, for the edited column
+                    ' (e.ColumnIndex), whatever the selection.
+                    .gf_GetChartOfAccDesc(Me.dgvTransferInOut, e.ColumnIndex)
                 End With
             End If
         End If
@@ -403,7 +407,7 @@ Public Class Trx_CashFlow_Template
                 End If
                 With pclsCashFlowStatement
                     .gf_TotalDebitCredit(Me.dgvNonCashIncome, Me.txtIncomeTotal)
-                    .gf_GetChartOfAccDesc(Me.dgvNonCashIncome, Me.dgvNonCashIncome.SelectedCells(0).ColumnIndex)
+                    .gf_GetChartOfAccDesc(Me.dgvNonCashIncome, e.ColumnIndex)
                 End With
             End If
         End If
@@ -444,7 +448,7 @@ Public Class Trx_CashFlow_Template
                         dbcValue.Value = dblValue.ToString("N0")
                     End If
                     Call pclsCashFlowStatement.gf_TotalDebitCredit(Me.dgvMIAcqDisp, Me.txMIAcqDispTotal)
-                    Call pclsCashFlowStatement.gf_GetMiAcqDispDesc(Me.dgvMIAcqDisp, Me.dgvMIAcqDisp.SelectedCells(0).ColumnIndex)
+                    Call pclsCashFlowStatement.gf_GetMiAcqDispDesc(Me.dgvMIAcqDisp, e.ColumnIndex)
                 End If
             End If
         End With
@@ -465,6 +469,7 @@ Public Class Trx_CashFlow_Template
 #Region " Common Events "
     Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
         sFinTemplateCode = ""
+        intDeleteDirty = 0
         Me.sUseRecuringFinTemplateCode = ""
         With Me.pclsCashFlowTemplate
             Call .gf_ClearForm(Me)
@@ -672,11 +677,13 @@ Public Class Trx_CashFlow_Template
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' This suppresses the save prompt in tabpDetails_Leave while the close prompt is showing.
         Me.intClickTime = 1
-        If gf_CloseForm(Me, Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, Me.mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Cleared only when the user chose not to save.
+            Me.mblnDirty = Modified.No
         End If
-        ' The flag is cleared here whether or not the save succeeded.
-        Me.mblnDirty = Modified.No
         Me.intClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click
@@ -709,29 +716,38 @@ Public Class Trx_CashFlow_Template
             ' Row 0 is the first row, so there is nothing above it. iCurRow moves only after the
             ' record has been retrieved.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinTemplateCode
                 sFinTemplateCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_CashFlow_Template_Code").Value
                 Me.sUseRecuringFinTemplateCode = ""
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 Me.mblnDirty = Modified.No
                 iCurRow = iCurRow - 1
                 Me.tabCashFlow.SelectTab("tabpCashFlowMovement")
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
         Try
             ' The last valid index is Rows.Count - 1.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
+                Dim sPrevCode As String = sFinTemplateCode
                 sFinTemplateCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_CashFlow_Template_Code").Value
                 Me.sUseRecuringFinTemplateCode = ""
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 Me.mblnDirty = Modified.No
                 iCurRow = iCurRow + 1
                 Me.tabCashFlow.SelectTab("tabpCashFlowMovement")
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -20,6 +20,10 @@ Public Class Trx_Entity_InvestingCo
     Private fMdiForm As New mdiMain
     Private ClickTime As Integer
 
+    Private Sub Trx_Entity_InvestingCo_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Trx_Entity_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.mblnDirty = "0"
         ' Field lengths come from the "Trx_Investing_Company" definition.
@@ -99,6 +103,7 @@ Public Class Trx_Entity_InvestingCo
         tabInfomation.SelectTab("tabpDetails")
         Call ClearForm()
         sEntityHistoryCode = ""
+        DeleteDirty = "0"
         sFinEntityMainCode = ""
         cboEntity.Enabled = True
         Me.mblnDirty = "0"
@@ -127,13 +132,12 @@ Public Class Trx_Entity_InvestingCo
         If ClickTime = 1 Then
             Exit Sub
         End If
-        ' Only prompt when focus has moved to the tab control itself. mblnDirty is set to "1"
-        ' whatever the answer is.
+        ' Only prompt when focus has moved to the tab control itself. mblnDirty is left as Save
+        ' and New set it, or as it was when the answer is No.
         If tabInfomation.Focused Then
             If clsData.gf_CloseForm(Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 Call tlbBsForm_ToolBarbtnSaveNNew_Click()
             End If
-            Me.mblnDirty = "1"
         End If
     End Sub
 
@@ -152,6 +156,7 @@ Public Class Trx_Entity_InvestingCo
                                 Call .gf_IntializeForm(dgvSummary, cboEntity, cboInvestingCo, cboInvestingCompanyName)
                                 Call ClearForm()
                                 sEntityHistoryCode = ""
+                                DeleteDirty = "0"
                                 sFinEntityMainCode = ""
                                 Me.mblnDirty = "0"
                                 tabInfomation.SelectTab("tabpSummary")
@@ -190,6 +195,7 @@ Public Class Trx_Entity_InvestingCo
                     Call ClearForm()
                     cboEntity.Focus()
                     sEntityHistoryCode = ""
+                    DeleteDirty = "0"
                     sFinEntityMainCode = ""
                     Me.mblnDirty = "0"
                 End If
@@ -243,17 +249,21 @@ Public Class Trx_Entity_InvestingCo
         ' ClickTime = 1 makes tabpDetails_Leave skip its save prompt while the close prompt is
         ' open, so the user is not asked twice.
         ClickTime = 1
-        ' Yes runs the full save-and-close path; mblnDirty is then reset so the form does not
-        ' prompt again.
-        If clsData.gf_CloseForm(Me, Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        ' Yes runs the full save-and-close path; mblnDirty is reset only when the changes are
+        ' discarded, so a failed save still prompts on the next close.
+        Dim dlgResult As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, Me.mblnDirty)
+        If dlgResult = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgResult = Windows.Forms.DialogResult.No Then
+            Me.mblnDirty = "0"
         End If
-        Me.mblnDirty = "0"
         ' Reset so later tab changes prompt again.
         ClickTime = 0
 
     End Sub
     Private Sub NavigateUp()
+        Dim sPrevHistoryCode As String = sEntityHistoryCode
+        Dim sPrevMainCode As String = sFinEntityMainCode
         Try
             If iCurRow > 0 Then
                 ' Column 2 of the summary grid holds the entity main code used for the
@@ -271,11 +281,16 @@ Public Class Trx_Entity_InvestingCo
             End If
 
         Catch Ex As Exception
-
+            Double_click = 0
+            sEntityHistoryCode = sPrevHistoryCode
+            sFinEntityMainCode = sPrevMainCode
+            gclsError.gf_ErrorHandler(Ex, True)
         End Try
 
     End Sub
     Private Sub NavigateDown()
+        Dim sPrevHistoryCode As String = sEntityHistoryCode
+        Dim sPrevMainCode As String = sFinEntityMainCode
         Try
             ' The last row index is Count - 1, so at that row this does nothing.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
@@ -292,7 +307,10 @@ Public Class Trx_Entity_InvestingCo
             End If
 
         Catch Ex As Exception
-
+            Double_click = 0
+            sEntityHistoryCode = sPrevHistoryCode
+            sFinEntityMainCode = sPrevMainCode
+            gclsError.gf_ErrorHandler(Ex, True)
         End Try
 
     End Sub

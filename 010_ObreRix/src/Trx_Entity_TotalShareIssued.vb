@@ -20,6 +20,10 @@ Public Class Trx_Entity_TotalShareIssued
     Private PrevTotalShare As Decimal
     Private ClickTime As Integer
 
+    Private Sub Trx_Entity_TotalShareIssued_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Trx_Entity_TotalShareIssued_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         mblnDirty = clsData.Modified.False
         ' Delete stays hidden until a loaded record is found to be the entity's latest.
@@ -161,6 +165,8 @@ Public Class Trx_Entity_TotalShareIssued
                     Call ClearForm()
                     cboEntity.Focus()
                     sFinEntityMainCode = ""
+                    DeleteDirty = 0
+                    sEntityHistoryCode = ""
                     mblnDirty = clsData.Modified.False
                 End If
             End If
@@ -169,10 +175,12 @@ Public Class Trx_Entity_TotalShareIssued
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgResult As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgResult = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgResult = DialogResult.No Then
+            mblnDirty = clsData.Modified.False
         End If
-        mblnDirty = clsData.Modified.False
         ClickTime = 0
     End Sub
 
@@ -218,6 +226,8 @@ Public Class Trx_Entity_TotalShareIssued
     End Sub
 
     Private Sub NavigateUp()
+        Dim sPrevHistoryCode As String = sEntityHistoryCode
+        Dim sPrevMainCode As String = sFinEntityMainCode
         Try
             ' Stops at the first row. Clicking Up there does nothing.
             If iCurRow > 0 Then
@@ -234,11 +244,16 @@ Public Class Trx_Entity_TotalShareIssued
 
             End If
         Catch ex As Exception
-
+            sEntityHistoryCode = sPrevHistoryCode
+            sFinEntityMainCode = sPrevMainCode
+            Double_click = 0
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
     Private Sub NavigateDown()
+        Dim sPrevHistoryCode As String = sEntityHistoryCode
+        Dim sPrevMainCode As String = sFinEntityMainCode
         Try
             ' Stops at the last row, and also when the grid is empty.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
@@ -251,6 +266,10 @@ Public Class Trx_Entity_TotalShareIssued
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            sEntityHistoryCode = sPrevHistoryCode
+            sFinEntityMainCode = sPrevMainCode
+            Double_click = 0
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 

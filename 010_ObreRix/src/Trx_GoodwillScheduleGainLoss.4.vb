@@ -263,7 +263,7 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
                 ' that rate is above zero. Rows whose column 7 is "BS" take the closing rate and
                 ' all others the average rate; with a closing rate of 4.2, a BS row at 0 becomes
                 ' 4.2 when editing starts.
-                If Me.dgTB1.Rows(Me.dgTB1.SelectedCells(0).RowIndex).Cells(4).Value = 0 Then
+                If clsExtended.IsDBNumberNull(Me.dgTB1.Rows(Me.dgTB1.SelectedCells(0).RowIndex).Cells(4).Value) = 0 Then
                     If Me.dgTB1.Rows(Me.dgTB1.SelectedCells(0).RowIndex).Cells(7).Value = "BS" Then
                         'closing rate
                         If clsExtended.IsDBNumberNull(Me.numTB1ClosingRate.Text) > 0 Then
@@ -306,14 +306,14 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
                         DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value).ToString("N13"))
                     End If
                 End If
-                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(Me.dgTB1, .SelectedCells(0).ColumnIndex, False)
+                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(Me.dgTB1, e.ColumnIndex, False)
                 ' Runs after the cell is reformatted, so the row and the debit and credit totals
                 ' use the formatted values.
-                pclsTrxGoodwillScheduleMain.ForexComputationTB(Me.dgTB1, .SelectedCells(0).RowIndex, Me.cboType.Text("code"), Me.numTB1TotalDebit, Me.numTB1TotalCredit)
+                pclsTrxGoodwillScheduleMain.ForexComputationTB(Me.dgTB1, e.RowIndex, Me.cboType.Text("code"), Me.numTB1TotalDebit, Me.numTB1TotalCredit)
                 ' Only a nonzero rate is formatted again after the computation.
-                If clsExtended.IsDBNumberNull(.Item(4, .SelectedCells(0).RowIndex).Value) <> 0 Then
-                    .Item(4, .SelectedCells(0).RowIndex).Value = _
-                      DrateTix.clsExtend.gf_NumBoxFormatNumber(.Item(4, .SelectedCells(0).RowIndex).Value)
+                If clsExtended.IsDBNumberNull(.Item(4, e.RowIndex).Value) <> 0 Then
+                    .Item(4, e.RowIndex).Value = _
+                      DrateTix.clsExtend.gf_NumBoxFormatNumber(.Item(4, e.RowIndex).Value)
                 End If
             End If
         End With
@@ -335,7 +335,7 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
             If Me.dgTB2.SelectedCells.Count > 0 Then
                 pclsTrxGoodwillScheduleMain.gf_DatagridLookupColumnTB(Me.dgTB2, Me.dgTB2.SelectedCells(0).ColumnIndex)
                 ' Same prefill as the first grid, using this grid's own closing and average rates.
-                If Me.dgTB2.Rows(Me.dgTB2.SelectedCells(0).RowIndex).Cells(4).Value = 0 Then
+                If clsExtended.IsDBNumberNull(Me.dgTB2.Rows(Me.dgTB2.SelectedCells(0).RowIndex).Cells(4).Value) = 0 Then
                     If Me.dgTB2.Rows(Me.dgTB2.SelectedCells(0).RowIndex).Cells(7).Value = "BS" Then
                         'closing rate
                         If clsExtended.IsDBNumberNull(Me.numTB2ClosingRate.Text) > 0 Then

@@ -264,13 +264,15 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgAnswer As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgAnswer = Windows.Forms.DialogResult.Yes Then
             ' Answering Yes saves through the Save and Close handler.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgAnswer = Windows.Forms.DialogResult.No Then
+            ' Reset only after No. After Cancel or a failed save the form stays open with its
+            ' edits, so the prompt is raised again.
+            mblnDirty = clsData.Modified.unchange
         End If
-
-        ' Reset whatever the answer, so the prompt is not raised again.
-        mblnDirty = clsData.Modified.unchange
         iClickTime = 0
     End Sub
 
@@ -291,9 +293,10 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
                 End If
             End With
         Catch ex As Exception
-            ' Any failure while building or showing the report ends here without a message. Only
-            ' the main window's cursor is set back to default.
+            ' Any failure while building or showing the report ends here. The main window's
+            ' cursor is set back to default and the error message is shown.
             My.Forms.mdiMain.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -150,9 +150,14 @@ Partial Class Trx_GoodwillScheduleMain
         ' close runs, so the user is asked once.
         iClickTime = 1
         ' Offers to save only through the close prompt. A Yes runs Save and Close first.
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
-        ' The dirty flag is cleared whatever the answer, so no later prompt fires for this data.
-        mblnDirty = clsData.Modified.No
+        Dim dlgAnswer As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgAnswer = Windows.Forms.DialogResult.Yes Then
+            tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgAnswer = Windows.Forms.DialogResult.No Then
+            ' The dirty flag is cleared only after No; after Cancel or a failed save the form
+            ' stays open and a later close prompts again.
+            mblnDirty = clsData.Modified.No
+        End If
         iClickTime = 0
     End Sub
 
@@ -170,6 +175,7 @@ Partial Class Trx_GoodwillScheduleMain
         Catch ex As Exception
             ' Restores the cursor if the report fails partway.
             mdiMain.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -226,7 +232,7 @@ Partial Class Trx_GoodwillScheduleMain
     End Sub
 
     Private Sub tabpDetails_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
-        mdiMain.ErrorProvider.Clear()
+        fMdiForm.ErrorProvider.Clear()
         ' Skipped while a close is in progress, to avoid a second prompt.
         If iClickTime = 1 Then Exit Sub
         ' Prompts only when focus has moved to the tab strip, meaning the user clicked another

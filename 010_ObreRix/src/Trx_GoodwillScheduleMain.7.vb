@@ -101,7 +101,7 @@ Partial Public Class Trx_GoodwillScheduleMain
                 ' A zero rate on the row is filled from the header, using the closing rate when
                 ' column 7 is "BS" and the average rate otherwise. A rate the user already keyed
                 ' in is kept.
-                If dgTB1.Rows(dgTB1.SelectedCells(0).RowIndex).Cells(4).Value = 0 Then
+                If IsDBNumberNull(dgTB1.Rows(dgTB1.SelectedCells(0).RowIndex).Cells(4).Value) = 0 Then
                     If dgTB1.Rows(dgTB1.SelectedCells(0).RowIndex).Cells(7).Value = "BS" Then
                         ' The header rate is copied only when positive. ClearForm resets it to
                         ' "0", so no default applies until a rate is entered.
@@ -142,14 +142,14 @@ Partial Public Class Trx_GoodwillScheduleMain
                         .Rows(e.RowIndex).Cells(e.ColumnIndex).Value = gf_NumBoxFormatNumber(IsDBNumberNull(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value).ToString("N13"))
                     End If
                 End If
-                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB1, .SelectedCells(0).ColumnIndex, False)
+                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB1, e.ColumnIndex, False)
                 ' This runs after the formatting above, so the row and the totals are computed
                 ' from the values as displayed.
-                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB1, .SelectedCells(0).RowIndex, cboType.Text("code"), numTB1TotalDebit, numTB1TotalCredit)
+                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB1, e.RowIndex, cboType.Text("code"), numTB1TotalDebit, numTB1TotalCredit)
 
                 ' A zero rate is not passed through the number-box formatting.
-                If IsDBNumberNull(.Item(4, .SelectedCells(0).RowIndex).Value) <> 0 Then
-                    .Item(4, .SelectedCells(0).RowIndex).Value = gf_NumBoxFormatNumber(.Item(4, .SelectedCells(0).RowIndex).Value)
+                If IsDBNumberNull(.Item(4, e.RowIndex).Value) <> 0 Then
+                    .Item(4, e.RowIndex).Value = gf_NumBoxFormatNumber(.Item(4, e.RowIndex).Value)
                 End If
 
             End If
@@ -173,7 +173,7 @@ Partial Public Class Trx_GoodwillScheduleMain
         Try
             If dgTB2.SelectedCells.Count > 0 Then
                 pclsTrxGoodwillScheduleMain.gf_DatagridLookupColumnTB(dgTB2, dgTB2.SelectedCells(0).ColumnIndex)
-                If dgTB2.Rows(dgTB2.SelectedCells(0).RowIndex).Cells(4).Value = 0 Then
+                If IsDBNumberNull(dgTB2.Rows(dgTB2.SelectedCells(0).RowIndex).Cells(4).Value) = 0 Then
                     If dgTB2.Rows(dgTB2.SelectedCells(0).RowIndex).Cells(7).Value = "BS" Then
                         ' The same defaulting as TB1, using the TB2 header rates.
                         If IsDBNumberNull(numTB2ClosingRate.Text) > 0 Then dgTB2.Rows(dgTB2.SelectedCells(0).RowIndex).Cells(4).Value = IsDBNumberNull(numTB2ClosingRate.Text)
@@ -205,12 +205,12 @@ Partial Public Class Trx_GoodwillScheduleMain
                         .Rows(e.RowIndex).Cells(e.ColumnIndex).Value = gf_NumBoxFormatNumber(IsDBNumberNull(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value).ToString("N13"))
                     End If
                 End If
-                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB2, .SelectedCells(0).ColumnIndex, False)
+                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB2, e.ColumnIndex, False)
                 ' Totals are written to the TB2 debit and credit boxes.
-                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB2, .SelectedCells(0).RowIndex, cboType.Text("code"), numTB2TotalDebit, numTB2TotalCredit)
+                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB2, e.RowIndex, cboType.Text("code"), numTB2TotalDebit, numTB2TotalCredit)
 
-                If IsDBNumberNull(.Item(4, .SelectedCells(0).RowIndex).Value) <> 0 Then
-                    .Item(4, .SelectedCells(0).RowIndex).Value = gf_NumBoxFormatNumber(.Item(4, .SelectedCells(0).RowIndex).Value)
+                If IsDBNumberNull(.Item(4, e.RowIndex).Value) <> 0 Then
+                    .Item(4, e.RowIndex).Value = gf_NumBoxFormatNumber(.Item(4, e.RowIndex).Value)
                 End If
             End If
         End With
@@ -230,7 +230,7 @@ Partial Public Class Trx_GoodwillScheduleMain
         Try
             If dgTB3.SelectedCells.Count > 0 Then
                 pclsTrxGoodwillScheduleMain.gf_DatagridLookupColumnTB(dgTB3, dgTB3.SelectedCells(0).ColumnIndex)
-                If dgTB3.Rows(dgTB3.SelectedCells(0).RowIndex).Cells(4).Value = 0 Then
+                If IsDBNumberNull(dgTB3.Rows(dgTB3.SelectedCells(0).RowIndex).Cells(4).Value) = 0 Then
                     If dgTB3.Rows(dgTB3.SelectedCells(0).RowIndex).Cells(7).Value = "BS" Then
                         ' The same defaulting as TB1, using the TB3 header rates.
                         If IsDBNumberNull(numTB3ClosingRate.Text) > 0 Then dgTB3.Rows(dgTB3.SelectedCells(0).RowIndex).Cells(4).Value = IsDBNumberNull(numTB3ClosingRate.Text)
@@ -262,12 +262,12 @@ Partial Public Class Trx_GoodwillScheduleMain
                         .Rows(e.RowIndex).Cells(e.ColumnIndex).Value = gf_NumBoxFormatNumber(IsDBNumberNull(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value).ToString("N13"))
                     End If
                 End If
-                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB3, .SelectedCells(0).ColumnIndex, False)
+                pclsTrxGoodwillScheduleMain.gf_GetChartOfAccDesc(dgTB3, e.ColumnIndex, False)
                 ' Totals are written to the TB3 debit and credit boxes.
-                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB3, .SelectedCells(0).RowIndex, cboType.Text("code"), numTB3TotalDebit, numTB3TotalCredit)
+                pclsTrxGoodwillScheduleMain.ForexComputationTB(dgTB3, e.RowIndex, cboType.Text("code"), numTB3TotalDebit, numTB3TotalCredit)
 
-                If IsDBNumberNull(.Item(4, .SelectedCells(0).RowIndex).Value) <> 0 Then
-                    .Item(4, .SelectedCells(0).RowIndex).Value = gf_NumBoxFormatNumber(.Item(4, .SelectedCells(0).RowIndex).Value)
+                If IsDBNumberNull(.Item(4, e.RowIndex).Value) <> 0 Then
+                    .Item(4, e.RowIndex).Value = gf_NumBoxFormatNumber(.Item(4, e.RowIndex).Value)
                 End If
             End If
         End With

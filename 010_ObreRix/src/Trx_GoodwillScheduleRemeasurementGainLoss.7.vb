@@ -114,11 +114,13 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
         ' closes, so the user is asked only once.
         iClickTime = 1
 
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then '3.5.0.13 start
+        Dim dlgAnswer As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgAnswer = Windows.Forms.DialogResult.Yes Then '3.5.0.13 start
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgAnswer = Windows.Forms.DialogResult.No Then
+            ' Reset only after No; after Cancel or a failed save the edits stay marked.
+            mblnDirty = False
         End If
-        ' Reset after the prompt so later tab changes prompt again.
-        mblnDirty = False
         iClickTime = 0
     End Sub
 
@@ -142,9 +144,10 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
                 End If
             End With
         Catch ex As Exception
-            ' Any failure while building or showing the report only restores the default cursor on
-            ' the main MDI form.
+            ' Any failure while building or showing the report restores the default cursor on
+            ' the main MDI form and tells the user why no report appeared.
             My.Forms.mdiMain.Cursor = Cursors.Default
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -199,7 +202,7 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
     End Sub
 
     Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
-        My.Forms.mdiMain.ErrorProvider.Clear()
+        fMdiForm.ErrorProvider.Clear()
 
         ' A close is already in progress and has handled the save prompt.
         If iClickTime = 1 Then

@@ -89,6 +89,7 @@ Partial Public Class Trx_Interco
                                 ' Clearing the code makes the next save create a new rule instead
                                 ' of updating the one just saved.
                                 sInterCoCode = ""
+                                DeleteDirty = 0
                                 ' sInterCoCopyCode is never cleared here. After a Copy, every
                                 ' further Save and New reloads the same source rule with a blank
                                 ' description.
@@ -123,13 +124,15 @@ Partial Public Class Trx_Interco
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' ClickTime stays 1 only while the close prompt and any save it triggers are running.
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgAnswer As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgAnswer = DialogResult.Yes Then
             ' Answering Yes runs the full Save and Close path. A failed validation there leaves
             ' the form open.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgAnswer = DialogResult.No Then
+            ' The flag is reset only after No, so the pending changes are dropped.
+            mblnDirty = clsData.Modified.Clean
         End If
-        ' The flag is reset whatever the answer, so after No the pending changes are dropped.
-        mblnDirty = clsData.Modified.Clean
         ClickTime = 0
     End Sub
 
@@ -143,6 +146,7 @@ Partial Public Class Trx_Interco
                     ' save inserts a new rule from the values still on screen.
                     sInterCoCopyCode = sInterCoCode
                     sInterCoCode = ""
+                    DeleteDirty = 0
                     txtIntercoDesc.Text = ""
                     mblnDirty = clsData.Modified.Clean
                     txtIntercoDesc.Focus()
@@ -262,6 +266,11 @@ Partial Public Class Trx_Interco
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
         Catch ex As Exception
+            bIsFormLoad = False
+            Cursor = Cursors.Default
+            Application.DoEvents()
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

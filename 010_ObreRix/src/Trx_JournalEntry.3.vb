@@ -19,6 +19,10 @@ Partial Public Class Trx_JournalEntry
     ''' </summary>
     Private iClickTime As Integer
 
+    Private Sub Trx_JournalEntry_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ''' <summary>
     ''' The business objects and the main window exist before InitializeComponent, whose property
     ''' settings already raise the change handlers that use them.
@@ -134,6 +138,7 @@ Partial Public Class Trx_JournalEntry
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -446,10 +451,12 @@ Partial Public Class Trx_JournalEntry
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
 

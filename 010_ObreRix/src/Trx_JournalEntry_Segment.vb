@@ -12,6 +12,10 @@ Public Class Trx_JournalEntry_Segment
     Public blnSegmet As Boolean = False
     Public sFinJournalCode As String
 
+    Private Sub Trx_JournalEntry_Segment_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ''' <summary>
     ''' Covers closing through the window itself, which skips the toolbar handlers.
     ''' </summary>
@@ -102,10 +106,10 @@ Public Class Trx_JournalEntry_Segment
             ' them.
             blnSegmet = True
             Hide()
-        End If
 
-        ' reset dirty flag
-        mblnDirty = Modified.No
+            ' reset dirty flag
+            mblnDirty = Modified.No
+        End If
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
@@ -196,7 +200,7 @@ Public Class Trx_JournalEntry_Segment
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub

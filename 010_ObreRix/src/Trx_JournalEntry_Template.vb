@@ -45,6 +45,10 @@ Public Class Trx_JournalEntry_Template
     Public lFilter As String
     Public dtTable As DataTable
 
+    Private Sub Trx_JournalEntry_Template_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     ''' <summary>
     ''' intClickTime = 1 makes tabpDetails_Leave skip its save prompt while the form closes.
     ''' </summary>
@@ -73,6 +77,8 @@ Public Class Trx_JournalEntry_Template
             chkReclassType.Visible = True
             bIsLoadForm = False
         Catch ex As Exception
+            bIsLoadForm = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -255,7 +261,7 @@ Public Class Trx_JournalEntry_Template
                 If .SelectedCells(0).ColumnIndex = 0 Or .SelectedCells(0).ColumnIndex = 1 Then
                     ' Only a non-empty value in account columns 0 or 1 sets the flag. Clearing an
                     ' account cell does not.
-                    If (.SelectedCells(0).Value <> "" Or .SelectedCells(0).Value <> "") Then
+                    If (Convert.ToString(.SelectedCells(0).Value) <> "" Or Convert.ToString(.SelectedCells(0).Value) <> "") Then
                         bCellIsChange = True
                     End If
                 End If
@@ -268,6 +274,7 @@ Public Class Trx_JournalEntry_Template
 
     Public Overridable Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
         sFinJournalTemplateCode = ""
+        intDeleteDirty = 0
         sUseRecuringFinTemplateCode = ""
 
         bIsLoadForm = True
@@ -390,14 +397,16 @@ Public Class Trx_JournalEntry_Template
 
     ''' <summary>
     ''' intClickTime is 1 while the prompt runs so the tab Leave handler does not ask a second time.
-    ''' The dirty flag is cleared whatever the answer.
+    ''' The dirty flag is cleared only on No; after Cancel or a failed save the next close asks again.
     ''' </summary>
     Public Overridable Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         intClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = clsData.Modified.NoModified
         End If
-        mblnDirty = clsData.Modified.NoModified
         intClickTime = 0
     End Sub
 
@@ -465,10 +474,15 @@ Public Class Trx_JournalEntry_Template
     Private Sub NavigateUp()
         Try
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_Journal_Template_Code").Value
                 sUseRecuringFinTemplateCode = ""
                 bIsLoadForm = True
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    bIsLoadForm = False
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 bIsLoadForm = False
 
                 intDeleteDirty = 1
@@ -476,7 +490,7 @@ Public Class Trx_JournalEntry_Template
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -484,10 +498,15 @@ Public Class Trx_JournalEntry_Template
         Try
             ' With 10 rows, index 9 is the last, so Down does nothing there.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_Journal_Template_Code").Value
                 sUseRecuringFinTemplateCode = ""
                 bIsLoadForm = True
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    bIsLoadForm = False
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 bIsLoadForm = False
 
                 intDeleteDirty = 1
@@ -495,7 +514,7 @@ Public Class Trx_JournalEntry_Template
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

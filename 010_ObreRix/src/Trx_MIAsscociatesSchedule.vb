@@ -62,6 +62,10 @@ Public Class Trx_MIAsscociatesSchedule
 
 #Region "Form Event"
 
+    Private Sub Trx_MIAsscociatesSchedule_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        fMdiForm.Dispose()
+    End Sub
+
     Private Sub Trx_MIAsscociatesSchedule_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' After the form has closed, a late tabpDetails Leave must not prompt or reinitialise
         ' controls.
@@ -395,6 +399,7 @@ Public Class Trx_MIAsscociatesSchedule
         ' Clear form
         pclsTrxMIAsscociatesSchedule.gf_ClearForm(Me)
         sFinGoodwillCode = ""
+        iDeleteDirty = 0
 
         ' Initialize Form
         pclsTrxMIAsscociatesSchedule.gf_IntializeForm(dgvSummary, cboEntity, cboGroup, cboType _
@@ -593,7 +598,7 @@ Public Class Trx_MIAsscociatesSchedule
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -652,7 +657,7 @@ Public Class Trx_MIAsscociatesSchedule
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -662,14 +667,16 @@ Public Class Trx_MIAsscociatesSchedule
         ' returns early instead of prompting a second time.
         iClickTime = 1
 
-        ' Answering Yes saves and closes. Either way, the flags are cleared afterwards.
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        ' Answering Yes saves and closes. The flags are cleared only after No, so after Cancel or
+        ' a failed save the form stays open with its edits still marked.
+        Dim dlgAnswer As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgAnswer = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgAnswer = Windows.Forms.DialogResult.No Then
+            mblnDirty = clsData.Modified.Unchange
+            ' Set flag
+            blnRecal = False
         End If
-
-        mblnDirty = clsData.Modified.Unchange
-        ' Set flag
-        blnRecal = False
         ' This is reset to 0 in case the form stays open, for example when the user declines or
         ' the save fails. Later tab switches then prompt again.
         iClickTime = 0
@@ -849,7 +856,7 @@ Public Class Trx_MIAsscociatesSchedule
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 #End Region
@@ -937,7 +944,7 @@ Public Class Trx_MIAsscociatesSchedule
     Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
 
         Dim PeroidEndDate As String = ""
-        mdiMain.ErrorProvider.Clear()
+        fMdiForm.ErrorProvider.Clear()
 
         ' iClickTime is 1 while the Close button is handled and after the form has closed. Any
         ' Leave raised by closing the form then skips the save prompt and the reset below.
@@ -1044,7 +1051,7 @@ Public Class Trx_MIAsscociatesSchedule
 
                 'Display With Debit & Credit Column
                 txtTotalDebit.Text = ltxtTotalDebit.Text
-                txtTotalCredit.Text = ltxtTotalDebit.Text
+                txtTotalCredit.Text = ltxtTotalCredit.Text
 
             ElseIf lstrSupportingSchedule = "W_MinorityInterestShareofProfit" Then
 
@@ -1070,7 +1077,7 @@ Public Class Trx_MIAsscociatesSchedule
 
                 'Display With Debit & Credit Column
                 txtTotalDebit.Text = ltxtTotalDebit.Text
-                txtTotalCredit.Text = ltxtTotalDebit.Text
+                txtTotalCredit.Text = ltxtTotalCredit.Text
 
             ElseIf lstrSupportingSchedule = "W_ProcessAssociate_piecemeal" Then
                 Dim AggregateCode As String = ""
@@ -1283,8 +1290,12 @@ Public Class Trx_MIAsscociatesSchedule
             ' At the first row nothing moves. iCurRow changes only after the neighbouring record
             ' is loaded.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinGoodwillCode
                 sFinGoodwillCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinGoodwillCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = clsData.Modified.Unchange
                 ' Set flags
                 blnRecal = False
@@ -1298,8 +1309,12 @@ Public Class Trx_MIAsscociatesSchedule
         Try
             ' The last summary row is Rows.Count - 1, so Down stops there.
             If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then
+                Dim sPrevCode As String = sFinGoodwillCode
                 sFinGoodwillCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinGoodwillCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = clsData.Modified.Unchange
                 ' Set flags
                 blnRecal = False
@@ -1352,6 +1367,7 @@ Public Class Trx_MIAsscociatesSchedule
             txtTotalCredit.Text = "0"
             txtTotalDebit.Text = "0"
             txtResult.Text = "0"
+            blnRecal = True
         End If
 
     End Sub

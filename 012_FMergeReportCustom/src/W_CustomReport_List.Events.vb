@@ -113,6 +113,21 @@ Partial Public Class W_CustomReport_List
     End Sub
 
     Private Sub dgFormula_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgFormula.RowsRemoved
+        ' Extra range lines follow their rows: keys after the removed rows move down, and lines
+        ' of the removed rows are deleted.
+        If dtblExtra IsNot Nothing Then
+            Dim nRangeRow As Integer
+            For i As Integer = dtblExtra.Rows.Count - 1 To 0 Step -1
+                If dtblExtra.Rows(i).RowState <> DataRowState.Deleted Then
+                    nRangeRow = CInt(dtblExtra.Rows(i).Item("RangeRow"))
+                    If nRangeRow > e.RowIndex + e.RowCount Then
+                        dtblExtra.Rows(i).Item("RangeRow") = nRangeRow - e.RowCount
+                    ElseIf nRangeRow > e.RowIndex Then
+                        dtblExtra.Rows(i).Delete()
+                    End If
+                End If
+            Next
+        End If
         Call dgFormula_RowsAdded(sender, Nothing)
     End Sub
 
@@ -197,8 +212,7 @@ Partial Public Class W_CustomReport_List
     Private Sub ImgBtnExport_Click(ByVal sender As System.Object) Handles ImgBtnExport.Click
         Try
             If pclsWCustomReport.gf_ValidateBatchProcessUserSecurities(pf_FormCode()) = False Then Exit Sub
-            FolderBrowserDialog.ShowDialog(Me)
-            If FolderBrowserDialog.SelectedPath = "" Then Exit Sub
+            If FolderBrowserDialog.ShowDialog(Me) <> Windows.Forms.DialogResult.OK OrElse FolderBrowserDialog.SelectedPath = "" Then Exit Sub
             If gclsError.gf_ErrorHandler("Do you want to export?", MessageBoxButtons.OKCancel, MessageBoxIcon.Information, True) <> Windows.Forms.DialogResult.OK Then Exit Sub
             stringName = InputBox("Please enter desired file name", "save As")
             If stringName = "" Then
@@ -216,7 +230,7 @@ Partial Public Class W_CustomReport_List
                 pclsWCustomReport.gf_ExportToExcel(dgFormula, False, FolderBrowserDialog.SelectedPath, cboReportType.Text("ParameterID"), stringName, dtblExtra)
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -231,7 +245,7 @@ Partial Public Class W_CustomReport_List
                 End If
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
         Finally
             Me.Cursor = Cursors.Default
         End Try

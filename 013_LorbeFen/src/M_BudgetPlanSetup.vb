@@ -31,6 +31,7 @@ Public Class M_BudgetPlanSetup
         ' An empty sFinCode means no existing entry is loaded. It is cleared the same way after
         ' Save and New, and after saving during navigation.
         sFinCode = ""
+        DeleteDirty = 0
         pclsBudgetPlanSetup.gf_ClearForm(Me)
         Me.tabInfomation.SelectTab("tabpDetails")
         mblnDirty = Modified.Unmodified
@@ -44,6 +45,7 @@ Public Class M_BudgetPlanSetup
                         .gf_DeleteRecord(sFinCode, Me.Name)
                         .gf_IntializeForm(dgvSummary, txtCode, txtDescription)
                         .gf_ClearForm(Me)
+                        DeleteDirty = 0
                         'display the no modified
                         mblnDirty = Modified.Unmodified
                         'Display the summary tab
@@ -83,6 +85,7 @@ Public Class M_BudgetPlanSetup
                     .gf_ClearForm(Me)
                     'Set to save new 
                     sFinCode = ""
+                    DeleteDirty = 0
                     'display the transaction no modified
                     mblnDirty = Modified.Unmodified
                 End If
@@ -94,12 +97,14 @@ Public Class M_BudgetPlanSetup
         ' ClickTime = 1 tells tabpDetails_Leave to skip its own prompt while the form closes, so
         ' the user is asked only once. It is reset to 0 below.
         ClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             'Save data to database
             Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            'display the transaction no modified
+            mblnDirty = Modified.Unmodified
         End If
-        'display the transaction no modified
-        mblnDirty = Modified.Unmodified
         ClickTime = 0
     End Sub
 
@@ -210,6 +215,7 @@ Public Class M_BudgetPlanSetup
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -223,7 +229,7 @@ Public Class M_BudgetPlanSetup
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
    
@@ -257,10 +263,8 @@ Public Class M_BudgetPlanSetup
                 Me.tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsBudgetPlanSetup.gf_ClearForm(Me)
+                mblnDirty = Modified.Unmodified
             End If
-
-            'Mark form as modified
-            mblnDirty = Modified.Modified
         End If
     End Sub
 End Class

@@ -70,6 +70,7 @@ Public Class M_ReportingGroup
                         If .gf_DeleteRecord(sFinCode, True, Me.Name) = True Then
                             ClearForm()
                             .gf_IntializeForm(dgvSummary)
+                            DeleteDirty = 0
                             mblnDirty = False
                             tabInfomation.SelectTab("tabpSummary")
                             txtReportingGroupCode.Focus()
@@ -112,12 +113,14 @@ Public Class M_ReportingGroup
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             ' Yes saves and closes through Save and Close. If validation or save fails, the form
             ' stays open.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = 0
         End If
-        mblnDirty = 0
         iClickTime = 0
     End Sub
 
@@ -195,8 +198,8 @@ Public Class M_ReportingGroup
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 ClearForm()
+                mblnDirty = False
             End If
-            mblnDirty = True
         End If
     End Sub
 
@@ -265,6 +268,7 @@ Public Class M_ReportingGroup
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -278,7 +282,7 @@ Public Class M_ReportingGroup
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -149,21 +149,21 @@ Public Class Trx_Budget_JEntry_Template
                 ' Totals and balance are recomputed on every edit end and cell leave, so they
                 ' always reflect the grid as it stands.
                 pclsJournal.gf_TotalDebitCredit(Me.dgvDetails, Me.txtTotalDebit, Me.txtTotalCredit, Me.txtDiff)
-                If Me.dgvDetails.SelectedCells(0).ColumnIndex = 0 _
-            Or Me.dgvDetails.SelectedCells(0).ColumnIndex = 1 Then
+                If e.ColumnIndex = 0 _
+            Or e.ColumnIndex = 1 Then
                     ' bCellIsChange is set only by CellValueChanged on columns 0 or 1 outside
                     ' loading. The account description lookup and default retrieval therefore run
                     ' once per real change, and the flag is reset here.
                     If bCellIsChange = True Then
-                        pclsJournal.gf_GetChartOfAccDesc(Me.dgvDetails, Me.dgvDetails.SelectedCells(0).ColumnIndex, False)
-                        ' The Tag of column 0 in the selected row is passed to default retrieval.
-                        pclsTrxBudget_JEntry.RetrieveDefaultCustLocAssetBusiness(Me.cboEntity, Me.cboInvestingCo, Me.dgvDetails, Me.dgvDetails.Rows(Me.dgvDetails.SelectedCells(0).RowIndex).Cells(0).Tag)
+                        pclsJournal.gf_GetChartOfAccDesc(Me.dgvDetails, e.ColumnIndex, False)
+                        ' The Tag of column 0 in the edited row is passed to default retrieval.
+                        pclsTrxBudget_JEntry.RetrieveDefaultCustLocAssetBusiness(Me.cboEntity, Me.cboInvestingCo, Me.dgvDetails, Me.dgvDetails.Rows(e.RowIndex).Cells(0).Tag)
                         bCellIsChange = False
                     End If
-                ElseIf Me.dgvDetails.SelectedCells(0).ColumnIndex = 4 _
-                Or Me.dgvDetails.SelectedCells(0).ColumnIndex = 5 _
-                Or Me.dgvDetails.SelectedCells(0).ColumnIndex = 5 Then
-                    pclsJournal.gf_GetChartOfAccDesc(Me.dgvDetails, Me.dgvDetails.SelectedCells(0).ColumnIndex, False)
+                ElseIf e.ColumnIndex = 4 _
+                Or e.ColumnIndex = 5 _
+                Or e.ColumnIndex = 5 Then
+                    pclsJournal.gf_GetChartOfAccDesc(Me.dgvDetails, e.ColumnIndex, False)
                 End If
             End If
         End With
@@ -178,7 +178,7 @@ Public Class Trx_Budget_JEntry_Template
         With Me.dgvDetails
             If bIsLoadForm = False Then
                 If .SelectedCells(0).ColumnIndex = 0 Or .SelectedCells(0).ColumnIndex = 1 Then
-                    If .SelectedCells(0).Value <> "" Or .SelectedCells(0).Value <> "" Then
+                    If Convert.ToString(.SelectedCells(0).Value) <> "" Or Convert.ToString(.SelectedCells(0).Value) <> "" Then
                         bCellIsChange = True
                     End If
                 End If
@@ -187,6 +187,7 @@ Public Class Trx_Budget_JEntry_Template
     End Sub
     Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
         sFinJournalTemplateCode = ""
+        intDeleteDirty = 0
         ' bIsLoadForm is held True around the clear so grid changes are not taken as edits.
         ' mblnDirty is set last because the TextChanged handlers set it to Yes.
         sUseRecuringFinTemplateCode = ""
@@ -297,11 +298,13 @@ Public Class Trx_Budget_JEntry_Template
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         Me.intClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Cleared only when the user chose not to save.
+            mblnDirty = Modified.No
         End If
-        ' Cleared whatever the answer was, so no further unsaved-changes prompt follows.
-        mblnDirty = Modified.No
         Me.intClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnUp_Click() Handles tlbBsForm.ToolBarbtnUp_Click
@@ -360,16 +363,22 @@ Public Class Trx_Budget_JEntry_Template
             ' iCurRow indexes rows of the summary grid as currently shown. At the first row
             ' nothing happens.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = CType(Me.dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_Budget_Journal_Template_Code").Value, String)
                 sUseRecuringFinTemplateCode = ""
                 bIsLoadForm = True
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    bIsLoadForm = False
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 bIsLoadForm = False
                 intDeleteDirty = 1
                 mblnDirty = Modified.No
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -377,16 +386,22 @@ Public Class Trx_Budget_JEntry_Template
             ' At the last row nothing happens.
             If iCurRow < Me.dgvSummary.dgvData.Rows.Count - 1 Then
 
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = CType(Me.dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_Budget_Journal_Template_Code").Value, String)
                 sUseRecuringFinTemplateCode = ""
                 bIsLoadForm = True
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    bIsLoadForm = False
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 bIsLoadForm = False
                 intDeleteDirty = 1
                 mblnDirty = Modified.No
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click

@@ -188,6 +188,7 @@ Public Class M_AdvInterCo_Stock_Setup
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         'declare Form Variables and property variables
         sFinCode = ""                                           'set Auto Generate Code as empty
+        iDeleteDirty = 0
         sFinCOACopyCode = ""                                    '*01 Initailly, Copy Code is empty
         pclsMAdvInterCoStockSetup.gf_ClearForm(Me)         'Clear Form
         pclsMAdvInterCoStockSetup.gf_IntializeForm(dgvSummary, cboSales, cboPurchase, cboInventory _
@@ -297,10 +298,12 @@ Public Class M_AdvInterCo_Stock_Setup
         iClickTime = 1                                          '*04
         ' Yes goes through the full Save & Close path, including security and validation checks.
         ' If these fail, the form stays open.
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = clsData.Modified.NotModified
         End If
-        mblnDirty = clsData.Modified.NotModified
         iClickTime = 0                                          '*04
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click
@@ -404,7 +407,7 @@ Public Class M_AdvInterCo_Stock_Setup
         'To Navigate to Previous
         Try
             ' The bounds check keeps iCurRow within 0 to Rows.Count - 1. iCurRow changes only
-            ' after the retrieve succeeds, and errors are swallowed, so a failed move leaves the
+            ' after the retrieve succeeds, and errors are reported, so a failed move leaves the
             ' position unchanged.
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_Adv_StockCode").Value     'set AutoGenerate Code with Selected ID
@@ -415,6 +418,7 @@ Public Class M_AdvInterCo_Stock_Setup
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -431,6 +435,7 @@ Public Class M_AdvInterCo_Stock_Setup
                 iCurRow += 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     '*01  - ADD END --------------------

@@ -65,6 +65,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                 ' Clearing the code after the save means the next save creates a new rule rather
                 ' than updating the one just saved.
                 sInterCoCode = ""
+                iDeleteDirty = 0
 
                 ' Copy Mode implies Save and New is like a "Save As".
                 If sInterCoCopyCode <> "" Then
@@ -107,14 +108,15 @@ subExit:
         iClickTime = 1
 
         ' Save before exiting?
-        If gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             'Call Save Function Here
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            ' The flag is cleared only when the user declines to save, which discards the changes
+            ' without asking again.
+            mblnDirty = clsData.Modified.No
         End If
-
-        ' The flag is cleared whatever the answer, so declining to save discards the changes
-        ' without asking again.
-        mblnDirty = clsData.Modified.No
 
         iClickTime = 0
 
@@ -142,6 +144,7 @@ subExit:
 
                 ' InterCompany Code is empty (we are doing a new save).
                 sInterCoCode = ""
+                iDeleteDirty = 0
 
                 ' Intercompany description is empty (we are doing a new save).
                 txtIntercoDesc.Text = ""
@@ -218,6 +221,7 @@ subExit:
                             Me.Enabled = True
                             Me.BringToFront()
                             Me.Refresh()
+                            gclsError.gf_ErrorHandler(ex)
                         Finally
                             ' The Finally block restores the cursor, indicator and form state on
                             ' success and on failure.
@@ -301,7 +305,11 @@ subExit:
             SplashFrom.LoadingCircle1.Active = False
 
         Catch ex As Exception
-
+            bIsFormLoad = False
+            Cursor = Cursors.Default
+            Application.DoEvents()
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -35,6 +35,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                             ' copy waiting to be loaded.
                             sInterCoCode = ""
                             sInterCoCopyCode = ""
+                            iDeleteDirty = IntegrityFlag.False
                             mblnDirty = IntegrityFlag.False
                             Call TabEntityCOASelection.SelectTab("TabpSetting")
                             Call tabInfomation.SelectTab("tabpSummary")
@@ -120,6 +121,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                         ' The code is cleared before any copy data is loaded, so the next save
                         ' inserts a new setup instead of overwriting the one just saved.
                         sInterCoCode = ""
+                        iDeleteDirty = IntegrityFlag.False
                         'Copy
                         If sInterCoCopyCode <> "" Then
                             ' sInterCoCopyCode is not cleared here, so every later Save and New
@@ -160,12 +162,14 @@ Partial Public Class M_AdvInterco_Elimination_Setup
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' iClickTime stays True only while the close prompt and any save it starts are running.
         iClickTime = IntegrityFlag.True
-        If gf_CloseForm(Me, mblnDirty) = MsgBoxResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = MsgBoxResult.Yes Then
             ' Answering Yes goes through Save and Close, so the form still closes only if
             ' validation passes.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = MsgBoxResult.No Then
+            mblnDirty = IntegrityFlag.False
         End If
-        mblnDirty = IntegrityFlag.False
         iClickTime = IntegrityFlag.False
     End Sub
 
@@ -180,6 +184,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                     ' the next save stores the data as a new setup.
                     sInterCoCopyCode = sInterCoCode
                     sInterCoCode = ""
+                    iDeleteDirty = IntegrityFlag.False
                     txtIntercoDesc.Text = ""
                     'DirtyFlag
                     mblnDirty = IntegrityFlag.False
@@ -252,6 +257,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                             Me.Enabled = True
                             Me.BringToFront()
                             Me.Refresh()
+                            gclsError.gf_ErrorHandler(ex)
 
                         Finally
                             ' Finally restores the cursor, loading circle and form state whether

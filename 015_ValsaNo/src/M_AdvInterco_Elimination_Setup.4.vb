@@ -57,6 +57,11 @@ Out:
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
         Catch ex As Exception
+            bIsFormLoad = False
+            Cursor = Cursors.Default
+            Application.DoEvents()
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
@@ -226,7 +231,7 @@ Out:
 
                             ' Exclude All locks the account cells grey and read-only, since no
                             ' single account applies.
-                            If .Item("ExcludeAll") = "Yes" Then
+                            If IsDBStrNull(.Item("ExcludeAll")) = "Yes" Then
                                 blnExcludeAll = True
                             Else
                                 blnExcludeAll = False
@@ -346,9 +351,8 @@ Out:
                 chkInvLockUnselect.Checked = True
                 bIsFormLoad = False
                 bExitLoad = False
+                mblnDirty = Modified.UnChange
             End If
-            ' Set after either branch, whether the user saved or discarded.
-            mblnDirty = Modified.Changed
         End If
     End Sub
     Private Sub TabEntityCOASelection_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabEntityCOASelection.Click

@@ -72,6 +72,7 @@ Public Class M_AdvInterco_StockExclude_Setup
                         bIsFormLoad = False
                         sInterCoCode = ""
                         sInterCoCopyCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = 0
                         TabEntityCOASelection.SelectTab("TabEntityExclude")
                         tabInfomation.SelectTab("tabpSummary")
@@ -136,6 +137,7 @@ Public Class M_AdvInterco_StockExclude_Setup
                         ClearForm()
                         bIsFormLoad = False
                         sInterCoCode = ""
+                        iDeleteDirty = 0
 
                         ' After Save & New from a copy, the source set is loaded again into the
                         ' fresh form. The code box is refilled from the source and only the
@@ -165,11 +167,12 @@ Public Class M_AdvInterco_StockExclude_Setup
         ' A value of 1 makes tabpDetails_Leave skip its own save prompt while this close is
         ' handled. It is reset to 0 afterwards.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = 0
         End If
-
-        mblnDirty = 0
         iClickTime = 0
 
     End Sub
@@ -185,6 +188,7 @@ Public Class M_AdvInterco_StockExclude_Setup
                     ' save treat the grid contents as a new set.
                     sInterCoCopyCode = sInterCoCode
                     sInterCoCode = ""
+                    iDeleteDirty = 0
 
                     Me.txtCode.Text = ""
                     Me.txtIntercoDesc.Text = ""
@@ -245,9 +249,8 @@ Public Class M_AdvInterco_StockExclude_Setup
                 ClearForm()
 
                 bIsFormLoad = False
+                mblnDirty = Modified.UnModify
             End If
-            ' The form is marked modified after the prompt, whichever answer is given.
-            mblnDirty = Modified.Modify
         End If
     End Sub
 
@@ -332,6 +335,7 @@ Public Class M_AdvInterco_StockExclude_Setup
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sInterCoCode = ""
+        iDeleteDirty = 0
         sInterCoCopyCode = ""
         bIsFormLoad = True
 

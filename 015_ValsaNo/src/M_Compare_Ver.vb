@@ -104,6 +104,7 @@ Public Class M_Compare_Ver
     ''' <remarks></remarks>
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        iDeleteDirty = 0
 
         'Clear Form
         pclsMCompareVer.gf_ClearForm(Me)
@@ -148,6 +149,7 @@ Public Class M_Compare_Ver
 
                     ' Add new an row
                     sFinCode = ""
+                    iDeleteDirty = 0
 
                     'UnDirty Form
                     mblnDirty = clsData.Modified.No
@@ -215,6 +217,7 @@ Public Class M_Compare_Ver
 
             ' Add new an another row
             sFinCode = ""
+            iDeleteDirty = 0
 
             ' Set Code focus
             txtCode.Focus()
@@ -238,9 +241,10 @@ Public Class M_Compare_Ver
         ' anything is saved.
         If iDialogRes = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf iDialogRes = DialogResult.No Then
+            'UnDirty Form
+            mblnDirty = clsData.Modified.No
         End If
-        'UnDirty Form
-        mblnDirty = clsData.Modified.No
         iClickTime = 0
     End Sub
 
@@ -314,7 +318,7 @@ Public Class M_Compare_Ver
     ''' </summary>
     ''' <remarks>N/A</remarks>
     Private Sub NavigateUp()
-        ' Any exception is swallowed; iCurRow moves only after the record has been displayed.
+        ' Any exception is reported; iCurRow moves only after the record has been displayed.
         Try
             ' The first row has index 0, so Up does nothing there.
             If iCurRow > 0 Then
@@ -327,6 +331,7 @@ Public Class M_Compare_Ver
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             'Do nothing
         End Try
     End Sub
@@ -348,6 +353,7 @@ Public Class M_Compare_Ver
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             'Do nothing
         End Try
     End Sub
@@ -441,8 +447,8 @@ Public Class M_Compare_Ver
 
             ' Load Grid
             pclsMCompareVer.gf_IntializeForm(Me.dgvSummary)
+            mblnDirty = clsData.Modified.No
         End If
-        mblnDirty = clsData.Modified.Yes
 
     End Sub
 

@@ -242,6 +242,7 @@ Public Class M_DCF_Category
         bIsLoadForm = True
 
         sFinCode = ""
+        iDeleteDirty = 0
 
         ' The form is cleared before the new key is initialized, so no values from the previous
         ' record carry over.
@@ -377,6 +378,7 @@ Public Class M_DCF_Category
 
                     pclsMDCFCategory.gf_ClearForm(Me)
                     sFinCode = ""
+                    iDeleteDirty = 0
 
                     chkShowAll.Checked = False
 
@@ -405,13 +407,14 @@ Public Class M_DCF_Category
         iClickTime = 1
 
         ' Pop up message if data change
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Reset only when the user chose not to save, so later prompts raised while the form
+            ' closes do not ask again.
+            mblnDirty = clsData.Modified.UNCHANGED
         End If
-
-        ' Reset whatever the answer, so later prompts raised while the form closes do not ask
-        ' again.
-        mblnDirty = clsData.Modified.UNCHANGED
 
         iClickTime = 0
     End Sub
@@ -516,7 +519,7 @@ Public Class M_DCF_Category
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -528,7 +531,7 @@ Public Class M_DCF_Category
     Private Sub NavigateDown()
         Try
             ' Down stops at the last summary row. With 5 rows and iCurRow = 4, 4 < 4 is false and
-            ' nothing loads. Any error is swallowed, leaving iCurRow unchanged.
+            ' nothing loads. Any error is reported, leaving iCurRow unchanged.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinCode = dgvSummary.dgvData.Rows((iCurRow + 1)).Cells("Fin_DCF_Category_Code").Value
 
@@ -540,7 +543,7 @@ Public Class M_DCF_Category
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     '******************************************************************************

@@ -82,6 +82,7 @@ Public Class M_DataExtractExport_TemptPack_Other
         'Set IsLoadForm to True
         bIsLoadForm = True
         sFinCode = ""
+        iDeleteDirty = 0
         pclsDataExtractExportTemptPack.gf_ClearForm(Me)
         chkShowAll.Checked = False
         pclsDataExtractExportTemptPack.gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, "20000", "200, 220")
@@ -172,6 +173,7 @@ Public Class M_DataExtractExport_TemptPack_Other
                         bIsLoadForm = True
                         pclsDataExtractExportTemptPack.gf_ClearForm(Me)
                         sFinCode = ""
+                        iDeleteDirty = 0
                         chkShowAll.Checked = False
                         chkSelectAll.Checked = False
                         pclsDataExtractExportTemptPack.gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, "20000", "200, 220")
@@ -190,12 +192,14 @@ Public Class M_DataExtractExport_TemptPack_Other
         ' While this is 1, tabpDetails_Leave exits at once, so it does not raise its own save
         ' prompt while this close prompt runs.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             'If user press button yes then save and close window
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            'after user press button close then set mblnModefied to false
+            mblnDirty = Modified.Unchange
         End If
-        'after user press button close then set mblnModefied to false
-        mblnDirty = Modified.Unchange
         iClickTime = 0
     End Sub
 
@@ -279,6 +283,7 @@ Public Class M_DataExtractExport_TemptPack_Other
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -298,6 +303,7 @@ Public Class M_DataExtractExport_TemptPack_Other
                 iCurRow += 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -93,6 +93,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         bIsLoadForm = True
         sFinCode = ""
+        iDeleteDirty = 0
         pclsDataExtractExportTemptPack.gf_ClearForm(Me)
         chkShowAll.Checked = False
         pclsDataExtractExportTemptPack.gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, _
@@ -164,6 +165,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
                         bIsLoadForm = True
                         .gf_ClearForm(Me)
                         sFinCode = ""
+                        iDeleteDirty = 0
                         chkShowAll.Checked = False
                         chkSelectAll.Checked = False
                         .gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, _
@@ -182,11 +184,13 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' The flag is cleared only when the user chose not to save.
+            mblnDirty = clsData.Modified.NoData
         End If
-        ' The flag is cleared whatever the answer, so later prompts treat the form as clean.
-        mblnDirty = clsData.Modified.NoData
         iClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click
@@ -254,7 +258,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -269,6 +273,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

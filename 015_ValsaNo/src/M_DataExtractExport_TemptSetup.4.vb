@@ -52,6 +52,7 @@ Partial Public Class M_DataExtractExport_TemptSetup
         ' dirty, so the flag is cleared and dirty reset only after the reload.
         bIsLoadForm = True
         sFinCode = ""
+        iDeleteDirty = 0
         With pclsDataExtractExportTemptSetup
             .gf_ClearForm(Me)
             .gf_IntializeForm(dgvSummary, cboDataSource, cboPrimary, cboSecondary, cboSegmentType, cboSegment, cboBudgetPlan, cboBudgetJrActual1, cboBudgetJrActual2, cboCFMethod, dgvNTFS)
@@ -107,13 +108,14 @@ Partial Public Class M_DataExtractExport_TemptSetup
         intClickTime = 1
 
         ' Yes saves through Save & Close; if validation fails there, the form stays open.
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
 
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Dirty is cleared only when the user chose not to save.
+            mblnDirty = clsData.Modified.NotDirty
         End If
-
-        ' Dirty is cleared whatever answer was given.
-        mblnDirty = clsData.Modified.NotDirty
         intClickTime = 0
 
     End Sub
@@ -134,6 +136,7 @@ Partial Public Class M_DataExtractExport_TemptSetup
                         .gf_ClearForm(Me)
                         .gf_IntializeForm(dgvSummary, cboDataSource, cboPrimary, cboSecondary, cboSegmentType, cboSegment, cboBudgetPlan, cboBudgetJrActual1, cboBudgetJrActual2, cboCFMethod, dgvNTFS)
                         sFinCode = ""
+                        iDeleteDirty = 0
                         clearForm()
                         txtCode.Focus()
 
@@ -185,6 +188,7 @@ Partial Public Class M_DataExtractExport_TemptSetup
                             Exit Sub
                         End If
 
+                        iDeleteDirty = 0
                         mblnDirty = clsData.Modified.NotDirty
                         ' The details are now blank, so the summary tab is shown.
                         tabInfomation.SelectTab("tabpSummary")

@@ -56,6 +56,7 @@ Public Class M_Interco_OffSetExclude_Setup
 
                         sInterCoCode = ""
                         sInterCoCopyCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = clsData.Modified.UnModified
                         TabEntityCOASelection.SelectTab("TabEntityExclude")
                         tabInfomation.SelectTab("tabpSummary")
@@ -133,6 +134,7 @@ Public Class M_Interco_OffSetExclude_Setup
                         bIsFormLoad = False
 
                         sInterCoCode = ""
+                        iDeleteDirty = 0
                         ' While a copy source is set, each Save & New reloads that source's detail
                         ' rows for another copy. The source is cleared by Add, Delete, or
                         ' returning to the first tab.
@@ -164,11 +166,13 @@ Public Class M_Interco_OffSetExclude_Setup
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' Held at 1 only while the close prompt and save run. It is reset below on every path.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Reset only when the user chose not to save.
+            mblnDirty = clsData.Modified.UnModified
         End If
-        ' Reset whatever the answer, so later checks start clean.
-        mblnDirty = clsData.Modified.UnModified
         iClickTime = 0
     End Sub
 
@@ -185,6 +189,7 @@ Public Class M_Interco_OffSetExclude_Setup
                     ' source code is kept so Save & New can reload it.
                     sInterCoCopyCode = sInterCoCode
                     sInterCoCode = ""
+                    iDeleteDirty = 0
                     txtCode.Text = ""
                     txtIntercoDesc.Text = ""
 
@@ -232,8 +237,8 @@ Public Class M_Interco_OffSetExclude_Setup
                 bIsFormLoad = True
                 ClearForm()
                 bIsFormLoad = False
+                mblnDirty = clsData.Modified.UnModified
             End If
-            mblnDirty = clsData.Modified.Dirty
         End If
     End Sub
 
@@ -309,6 +314,7 @@ Public Class M_Interco_OffSetExclude_Setup
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sInterCoCode = ""
+        iDeleteDirty = 0
         sInterCoCopyCode = ""
 
         bIsFormLoad = True

@@ -241,6 +241,7 @@ Public Class M_Interco_TaxRate_Setup
                         ClearForm()
                         objInterco_TaxRate_Setup.gf_IntializeForm(dgvSummary)
                         objInterco_TaxRate_Setup.gf_IntializeForm(dgvDetail, dsPeriod)
+                        iDeleteDirty = 0
                         mblnDirty = clsData.Modified.NoChange
                         tabInfomation.SelectTab("tabpSummary")
                         txtCode.Focus()
@@ -256,12 +257,14 @@ Public Class M_Interco_TaxRate_Setup
         ' While this is 1, tabpDetails_Leave skips its own prompt, so the user is not asked twice
         ' during close.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = System.Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As System.Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = System.Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = System.Windows.Forms.DialogResult.No Then
+            ' This is cleared only when the user chose not to save, so a later close does not prompt
+            ' again for the same edits.
+            mblnDirty = clsData.Modified.NoChange
         End If
-        ' This is cleared whatever the answer, so a later close does not prompt again for the same
-        ' edits.
-        mblnDirty = clsData.Modified.NoChange
         iClickTime = 0
     End Sub
 
@@ -361,7 +364,7 @@ Public Class M_Interco_TaxRate_Setup
 
     Private Sub NavigateUp()
         Try
-            ' iCurRow changes only after the retrieval succeeds. An exception is swallowed and
+            ' iCurRow changes only after the retrieval succeeds. An exception is reported and
             ' leaves the position where it was.
             If iCurRow > 0 Then
                 sFinCode = CStr(dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_TaxRateCode").Value)
@@ -370,6 +373,7 @@ Public Class M_Interco_TaxRate_Setup
                 iCurRow -= 1
             End If
         Catch rowex As Exception
+            gclsError.gf_ErrorHandler(rowex)
         End Try
     End Sub
 
@@ -383,6 +387,7 @@ Public Class M_Interco_TaxRate_Setup
                 iCurRow += 1
             End If
         Catch rowex As Exception
+            gclsError.gf_ErrorHandler(rowex)
         End Try
     End Sub
 

@@ -104,6 +104,7 @@ Public Class M_InvTran_AgrCode_Setup
             If .gf_DeleteRecord(sFinCode, Me.Name) Then
                 ClearForm()
                 .gf_IntializeForm(Me.dgvSummary)
+                iDeleteDirty = 0
                 mblnDirty = Modified.No
                 tabInfomation.SelectTab("tabpSummary")
                 txtDescription.Focus()
@@ -113,10 +114,12 @@ Public Class M_InvTran_AgrCode_Setup
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
 
@@ -218,6 +221,7 @@ Public Class M_InvTran_AgrCode_Setup
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -232,6 +236,7 @@ Public Class M_InvTran_AgrCode_Setup
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -82,6 +82,7 @@ Public Class M_RJE_Setup_Group
                         If .gf_DeleteRecord(sFinCode, True, True, Me.Name) Then
                             ClearForm()
                             .gf_IntializeForm(dgvSummary)
+                            iDeleteDirty = 0
                             mblnDirty = FMergeBusiness.clsData.Modified.gbSaved
                             tabInfomation.SelectTab("tabpSummary")
                             txtCode.Focus()
@@ -96,8 +97,9 @@ Public Class M_RJE_Setup_Group
         ' Raised while the close prompt runs so that tabpDetails_Leave skips its own save prompt;
         ' reset to 0 once the close handling ends.
         iClickTime = 1
-        If FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then Call Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = FMergeBusiness.clsData.Modified.gbSaved
+        Dim dlgClose As Windows.Forms.DialogResult = FMergeBusiness.clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then Call Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
+        If dlgClose = Windows.Forms.DialogResult.No Then mblnDirty = FMergeBusiness.clsData.Modified.gbSaved
         iClickTime = 0
     End Sub
 
@@ -185,7 +187,7 @@ Public Class M_RJE_Setup_Group
 
     Private Sub NavigateUp()
         Try
-            ' On the first row nothing happens; errors are swallowed and iCurRow stays unchanged.
+            ' On the first row nothing happens; errors are reported and iCurRow stays unchanged.
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_RJe_Setup_Group_Code").Value
                 RetrieveFormData()
@@ -193,6 +195,7 @@ Public Class M_RJE_Setup_Group
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -206,6 +209,7 @@ Public Class M_RJE_Setup_Group
                 iCurRow += 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

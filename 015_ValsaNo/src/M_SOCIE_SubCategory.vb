@@ -103,6 +103,7 @@ Public Class M_SOCIE_SubCategory
     'Add New
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinSubCategoryCode = ""
+        iDeleteDirty = 0
         pclsSOCIESubCategory.gf_ClearForm(Me)
 
         bIsLoadForm = True
@@ -156,7 +157,7 @@ Public Class M_SOCIE_SubCategory
             dgvSubCategory.SelectedCells(0).ErrorText = ""
 
             If bCellIsChange = True Then
-                Call pclsJournal.gf_GetChartOfAccDesc(dgvSubCategory, dgvSubCategory.SelectedCells(0).ColumnIndex, False)
+                Call pclsJournal.gf_GetChartOfAccDesc(dgvSubCategory, e.ColumnIndex, False)
                 bCellIsChange = False
             End If
         End If
@@ -204,6 +205,7 @@ Public Class M_SOCIE_SubCategory
                         dgvSubCategory.Enabled = False
                         bIsLoadForm = False
                         sFinSubCategoryCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = DralaNorBusiness.clsData.Modified.NotDirty
                         tabInfomation.SelectTab("tabpSummary")
                     End If
@@ -239,6 +241,7 @@ Public Class M_SOCIE_SubCategory
                     dgvSubCategory.Enabled = False
                     bIsLoadForm = False
                     sFinSubCategoryCode = ""
+                    iDeleteDirty = 0
                     txtSubCategoryCode.Focus()
                     mblnDirty = DralaNorBusiness.clsData.Modified.NotDirty
                 End If
@@ -252,12 +255,13 @@ Public Class M_SOCIE_SubCategory
         ' the tab during closing, does not show a second save prompt.
         iClickTime = 1
 
-        If DralaNorBusiness.clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = DralaNorBusiness.clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            ' Reset only when the user chose not to save.
+            mblnDirty = DralaNorBusiness.clsData.Modified.NotDirty
         End If
-
-        ' Reset whatever the answer, so nothing is reported as pending after the prompt.
-        mblnDirty = DralaNorBusiness.clsData.Modified.NotDirty
 
         iClickTime = 0
     End Sub
@@ -334,7 +338,7 @@ Public Class M_SOCIE_SubCategory
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -353,7 +357,7 @@ Public Class M_SOCIE_SubCategory
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -422,7 +426,7 @@ Public Class M_SOCIE_SubCategory
                     bIsLoadForm = False
 
                     iDeleteDirty = 0
-                    mblnDirty = DralaNorBusiness.clsData.Modified.Dirty
+                    mblnDirty = DralaNorBusiness.clsData.Modified.NotDirty
                 End With
             End If
         End If

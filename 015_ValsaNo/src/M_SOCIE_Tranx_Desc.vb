@@ -159,6 +159,7 @@ Public Class M_SOCIE_Tranx_Desc
         ' An empty sFinCode means no stored record is loaded. Delete, save-and-new and the summary
         ' tab reset it the same way.
         sFinCode = ""
+        iDeleteDirty = 0
         With pclsMSOCIETranxDesc
             .gf_ClearForm(Me)
             .gf_IntializeForm(Me.dgvDetails, True)
@@ -203,6 +204,7 @@ Public Class M_SOCIE_Tranx_Desc
                         .gf_IntializeForm(Me.dgvDetails, True)
                         dgvDetails.Enabled = False
                         sFinCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = clsData.Modified.isNotDirty
                         tabInfomation.SelectTab("tabpSummary")
                     End If
@@ -234,6 +236,7 @@ Public Class M_SOCIE_Tranx_Desc
                         .gf_IntializeForm(Me.dgvDetails, True)
                         dgvDetails.Enabled = False
                         sFinCode = ""
+                        iDeleteDirty = 0
                         txtSubCategoryCode.Focus()
                         mblnDirty = clsData.Modified.isNotDirty
                     End If
@@ -246,8 +249,9 @@ Public Class M_SOCIE_Tranx_Desc
         ' Set before gf_CloseForm so tabpDetails_Leave stays quiet while the save prompt and the
         ' close run.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = System.Windows.Forms.DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = clsData.Modified.isNotDirty
+        Dim dlgClose As System.Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = System.Windows.Forms.DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
+        If dlgClose = System.Windows.Forms.DialogResult.No Then mblnDirty = clsData.Modified.isNotDirty
         iClickTime = 0
     End Sub
 
@@ -311,7 +315,7 @@ Public Class M_SOCIE_Tranx_Desc
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-            'no catch
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -325,7 +329,7 @@ Public Class M_SOCIE_Tranx_Desc
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-            'no catch
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -378,7 +382,7 @@ Public Class M_SOCIE_Tranx_Desc
                     iDeleteDirty = 0
                 End With
                 'appear in summary-tab
-                mblnDirty = clsData.Modified.isDirty
+                mblnDirty = clsData.Modified.isNotDirty
             End If
         End If
     End Sub

@@ -49,6 +49,7 @@ Public Class M_SOPLInvtAdj
 
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        iDeleteDirty = 0
         pclsMSOPLInvtAdj.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         txtCode.Focus()
@@ -84,6 +85,7 @@ Public Class M_SOPLInvtAdj
                             .gf_ClearForm(Me)
                             .gf_IntializeForm(dgvSummary, cboOpenInv, cboCloseInv)
                             sFinCode = ""
+                            iDeleteDirty = 0
                             mblnDirty = Modified.No
                             tabInfomation.SelectTab("tabpSummary")
                         End If
@@ -113,6 +115,7 @@ Public Class M_SOPLInvtAdj
                         .gf_ClearForm(Me)
                         .gf_IntializeForm(dgvSummary, cboOpenInv, cboCloseInv)
                         sFinCode = ""
+                        iDeleteDirty = 0
                         txtCode.Focus()
                         mblnDirty = Modified.No
                     End If
@@ -125,11 +128,13 @@ Public Class M_SOPLInvtAdj
         ' Raised while the close prompt runs so tabpDetails_Leave skips its own prompt when the
         ' form closes; it is lowered again at the end of this handler.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Cleared only when the user chose not to save.
+            mblnDirty = Modified.No
         End If
-        ' Cleared whatever the answer, so later leave or close checks do not prompt again.
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
 
@@ -195,7 +200,7 @@ Public Class M_SOPLInvtAdj
             ' current row.
             iCurRow = iCurRow - 1
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -210,7 +215,7 @@ Public Class M_SOPLInvtAdj
             mblnDirty = Modified.No
             iCurRow = iCurRow + 1
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -268,7 +273,7 @@ Public Class M_SOPLInvtAdj
                     .gf_ClearForm(Me)
                     .gf_IntializeForm(dgvSummary, cboOpenInv, cboCloseInv)
                     iDeleteDirty = 0
-                    mblnDirty = Modified.Yes
+                    mblnDirty = Modified.No
                 End With
             End If
         End If

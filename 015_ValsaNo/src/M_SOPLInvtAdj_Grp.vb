@@ -78,6 +78,7 @@ Public Class M_SOPLInvtAdj_Grp
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         bIsLoadForm = True
         sFinCode = ""
+        iDeleteDirty = 0
 
         pclsMSOPLInvtAdjGrp.gf_ClearForm(Me)
         chkShowAll.Checked = False
@@ -159,6 +160,7 @@ Public Class M_SOPLInvtAdj_Grp
 
                         pclsMSOPLInvtAdjGrp.gf_ClearForm(Me)
                         Me.sFinCode = ""
+                        Me.iDeleteDirty = 0
                         chkShowAll.Checked = False
                         chkSelectAll.Checked = False
                         pclsMSOPLInvtAdjGrp.gf_IntializeForm(dgvSummary, Me.dgvSetup, sFinCode, Me.chkShowAll)
@@ -175,12 +177,13 @@ Public Class M_SOPLInvtAdj_Grp
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, Me.mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' The flag is cleared only when the user chose not to save.
+            Me.mblnDirty = 0
         End If
-        ' The flag is cleared whatever the answer, so anything that runs while closing sees no
-        ' pending changes.
-        Me.mblnDirty = 0
 
         iClickTime = 0
     End Sub
@@ -252,6 +255,7 @@ Public Class M_SOPLInvtAdj_Grp
                 Me.iCurRow = Me.iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -267,6 +271,7 @@ Public Class M_SOPLInvtAdj_Grp
                 Me.iCurRow = Me.iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -346,13 +346,14 @@ Public Class M_SmallBal_ExclList
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         iClickTime = 1
 
-        ' Yes saves and closes. Any other answer still clears the dirty flag.
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        ' Yes saves and closes. Only No clears the dirty flag.
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            'Set dirty to false
+            mblnDirty = clsData.Modified.No
         End If
-
-        'Set dirty to false
-        mblnDirty = clsData.Modified.No
 
         iClickTime = 0
     End Sub
@@ -443,11 +444,12 @@ Public Class M_SmallBal_ExclList
                 mblnDirty = clsData.Modified.No
 
                 ' Moved only after the load, so a failed load still updates the row. Any exception
-                ' is swallowed before this line, leaving the row unchanged.
+                ' is reported before this line, leaving the row unchanged.
                 iCurRow = iCurRow - 1
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -469,6 +471,7 @@ Public Class M_SmallBal_ExclList
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -536,7 +539,7 @@ Public Class M_SmallBal_ExclList
     End Sub
 
     ''' <summary>
-    ''' Exceptions are swallowed, so a failed retrieve leaves whatever the controls held before.
+    ''' Exceptions are reported, so a failed retrieve leaves whatever the controls held before.
     ''' </summary>
     Private Sub RetrieveFormData()
         Try
@@ -547,6 +550,7 @@ Public Class M_SmallBal_ExclList
                 tabExclList.SelectTab("TabUserDefine")
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -610,6 +614,7 @@ Public Class M_SmallBal_ExclList
                     Me.Enabled = True
                     Me.BringToFront()
                     Me.Refresh()
+                    gclsError.gf_ErrorHandler(ex)
 
                 Finally
                     'Set Mouse Icon to Default

@@ -56,6 +56,7 @@ Public Class M_XBRL_MainCategory
 #Region "dgvSummary Action"
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        iDeleteDirty = 0
         Call pclsMXBRLMainCategory.gf_ClearForm(Me)
         Call pclsMXBRLMainCategory.gf_IntializeForm(dgvFilter)
         dgvFilter.Enabled = False
@@ -116,6 +117,7 @@ Public Class M_XBRL_MainCategory
                             dgvFilter.Enabled = False
 
                             sFinCode = ""
+                            iDeleteDirty = 0
                             mblnDirty = Modified.Unchanged
                             tabInfomation.SelectTab("tabpSummary")
                         End If
@@ -148,6 +150,7 @@ Public Class M_XBRL_MainCategory
                         Call .gf_IntializeForm(dgvFilter)
                         dgvFilter.Enabled = False
                         sFinCode = ""
+                        iDeleteDirty = 0
 
                         'Default control
                         txtMainCategoryCode.Focus()
@@ -161,11 +164,13 @@ Public Class M_XBRL_MainCategory
         ' iClickTime goes back to 0 after the prompt and any save, so later tab leaves prompt
         ' again.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
 
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.Unchanged
         End If
-        mblnDirty = Modified.Unchanged
         iClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click
@@ -229,7 +234,7 @@ Public Class M_XBRL_MainCategory
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -243,7 +248,7 @@ Public Class M_XBRL_MainCategory
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region
@@ -306,7 +311,7 @@ Public Class M_XBRL_MainCategory
                 End With
 
                 iDeleteDirty = 0
-                mblnDirty = Modified.Changed
+                mblnDirty = Modified.Unchanged
             End If
         End If
     End Sub

@@ -98,6 +98,7 @@ Public Class M_XBRL_Section
 #Region "Control Event Procedures"
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinCode = ""
+        iDeleteDirty = Modified.No
         With pclsMXBRLSection
             'Clearing of form's controls
             .gf_ClearForm(Me)
@@ -159,6 +160,7 @@ Public Class M_XBRL_Section
 
                             dgvFilter.Enabled = False
                             sFinCode = ""
+                            iDeleteDirty = Modified.No
                             ' Set Not modified, because no change has been made yet
                             mblnDirty = Modified.No
                             tabInfomation.SelectTab("tabpSummary")
@@ -198,6 +200,7 @@ Public Class M_XBRL_Section
 
                         dgvFilter.Enabled = False
                         sFinCode = ""
+                        iDeleteDirty = Modified.No
                         txtSectionCode.Focus()
                         ' Set Not modified, because no change has been made yet
                         mblnDirty = Modified.No
@@ -213,11 +216,12 @@ Public Class M_XBRL_Section
 
         ' If there are unsaved edits and the user answers Yes, the record is saved and the form
         ' closed through Save and Close.
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.No
         End If
-
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
 
@@ -277,7 +281,7 @@ Public Class M_XBRL_Section
 #Region "Form Module Procedures"
     Private Sub NavigateUp()
         Try
-            ' At the first row nothing happens. Any error while loading the row is swallowed, and
+            ' At the first row nothing happens. Any error while loading the row is reported, and
             ' iCurRow is then left unchanged.
             If iCurRow > 0 Then
                 sFinCode = CType(dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_XBRL_Section_Code").Value, String)
@@ -287,6 +291,7 @@ Public Class M_XBRL_Section
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -300,6 +305,7 @@ Public Class M_XBRL_Section
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -360,7 +366,7 @@ Public Class M_XBRL_Section
 
                     dgvFilter.Enabled = False
                     iDeleteDirty = Modified.No
-                    mblnDirty = Modified.Yes
+                    mblnDirty = Modified.No
                 End With
             End If
         End If

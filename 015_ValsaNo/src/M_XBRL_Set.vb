@@ -60,6 +60,7 @@ Public Class M_XBRL_Set
         ' sFinCode holds the key of the record shown in the details tab. It is empty after Add,
         ' Delete, Save-and-New, or after saving before navigating.
         sFinCode = ""
+        iDeleteDirty = 0
         With pclsMXBRLSet
             Call .gf_ClearForm(Me)
             Call .gf_IntializeForm(dgvSummary, cboCurrency, cboMethodBS, cboMethodPL)
@@ -81,6 +82,7 @@ Public Class M_XBRL_Set
                         Call .gf_IntializeForm(dgvSummary, cboCurrency, cboMethodBS, cboMethodPL)
                         Call .gf_ClearForm(Me)
                         sFinCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = Modified.No
                         tabInfomation.SelectTab("tabpSummary")
                     End If
@@ -111,6 +113,7 @@ Public Class M_XBRL_Set
                     Call .gf_ClearForm(Me)
                     Call .gf_IntializeForm(dgvSummary, cboCurrency, cboMethodBS, cboMethodPL)
                     sFinCode = ""
+                    iDeleteDirty = 0
                     txtCode.Focus()
                     mblnDirty = Modified.No
                 End If
@@ -122,12 +125,13 @@ Public Class M_XBRL_Set
         ' Marks the close as in progress so that tabpDetails_Leave, which fires as the form
         ' closes, skips its own unsaved-changes prompt. gf_CloseForm has already asked.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' The flag is cleared only when the user chose not to save.
+            mblnDirty = Modified.No
         End If
-        ' The flag is cleared whatever the answer, so the form can close without being asked
-        ' again.
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click
@@ -179,6 +183,7 @@ Public Class M_XBRL_Set
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -193,6 +198,7 @@ Public Class M_XBRL_Set
 
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -247,8 +253,8 @@ Public Class M_XBRL_Set
         Else
             pclsMXBRLSet.gf_ClearForm(Me)
             pclsMXBRLSet.gf_IntializeForm(dgvSummary, cboCurrency, cboMethodBS, cboMethodPL)
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.Yes
     End Sub
 
 End Class

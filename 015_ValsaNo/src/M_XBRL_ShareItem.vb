@@ -60,6 +60,7 @@ Public Class M_XBRL_ShareItem
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         ' Empty code, so the next save creates a record instead of updating one.
         sFinCode = ""
+        iDeleteDirty = 0
         With pclsMXBRLShareItem
             .gf_ClearForm(Me)
         End With
@@ -79,6 +80,7 @@ Public Class M_XBRL_ShareItem
                 .gf_IntializeForm(dgvSummary, cboXBRLSet)
                 gs_ClearForm()
                 sFinCode = ""
+                iDeleteDirty = 0
                 mblnDirty = Modified.No
                 tabInfomation.SelectTab("tabpSummary")
             End If
@@ -105,6 +107,7 @@ Public Class M_XBRL_ShareItem
                 .gf_IntializeForm(dgvSummary, cboXBRLSet)
                 gs_ClearForm()
                 sFinCode = ""
+                iDeleteDirty = 0
                 Me.cboXBRLSet.Focus()
                 mblnDirty = Modified.No
             End If
@@ -114,12 +117,14 @@ Public Class M_XBRL_ShareItem
         ' While this is 1, tabpDetails_Leave returns early, so closing does not prompt about
         ' unsaved changes a second time.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             ' SaveNClose closes the form only if validation passes, so a failed validation leaves
             ' it open.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click
@@ -181,11 +186,11 @@ Public Class M_XBRL_ShareItem
                 ' DataTextChanged.
                 mblnDirty = Modified.No
                 ' The index moves only after a successful load. If anything throws, it is
-                ' swallowed and the position stays unchanged.
+                ' reported and the position stays unchanged.
                 iCurRow -= 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -200,7 +205,7 @@ Public Class M_XBRL_ShareItem
                 iCurRow += 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -255,7 +260,7 @@ Public Class M_XBRL_ShareItem
                 .gf_IntializeForm(dgvSummary, cboXBRLSet)
             End With
             gs_ClearForm()
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.Yes
     End Sub
 End Class

@@ -95,6 +95,7 @@ Public Class M_XBRL_SubCategory
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         ' An empty sFinCode means no record from the summary is loaded in the details tab.
         sFinCode = ""
+        iDeleteDirty = 0
         pclsMXBRLSubCategory.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         gs_ClearForm()
@@ -120,6 +121,7 @@ Public Class M_XBRL_SubCategory
                         gs_ClearForm()
 
                         sFinCode = ""
+                        iDeleteDirty = 0
                         mblnDirty = Modified.No
 
                         tabInfomation.SelectTab("tabpSummary")
@@ -153,6 +155,7 @@ Public Class M_XBRL_SubCategory
                     gs_ClearForm()
 
                     sFinCode = ""
+                    iDeleteDirty = 0
                     txtCode.Focus()
                     mblnDirty = Modified.No
                 End If
@@ -164,12 +167,14 @@ Public Class M_XBRL_SubCategory
         ' Closing fires tabpDetails_Leave, so iClickTime is held at 1 for this call to stop that
         ' handler from showing its own save prompt as well.
         iClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             ' A Yes answer saves through the Save and Close path, and the form stays open if
             ' validation fails there.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.No
         End If
-        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
 
@@ -232,6 +237,7 @@ Public Class M_XBRL_SubCategory
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -246,6 +252,7 @@ Public Class M_XBRL_SubCategory
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -313,9 +320,8 @@ Public Class M_XBRL_SubCategory
             pclsMXBRLSubCategory.gf_ClearForm(Me)
             pclsMXBRLSubCategory.gf_IntializeForm(dgvSummary, cboXBRLSet)
             gs_ClearForm()
+            mblnDirty = Modified.No
         End If
-
-        mblnDirty = Modified.Yes
 
     End Sub
 

@@ -210,12 +210,12 @@ Public Class Trx_AuditAdjustment_Template
             ' value.
             pclsJournalEntry.gf_TotalDebitCredit(dgvDetails, txtTotalDebit, txtTotalCredit, txtDiff)
 
-            pclsAuditAdjustment.gf_AuditAdjGetChartOfAccDesc(dgvDetails, dgvDetails.SelectedCells(0).ColumnIndex, False)
+            pclsAuditAdjustment.gf_AuditAdjGetChartOfAccDesc(dgvDetails, e.ColumnIndex, False)
 
-            If dgvDetails.SelectedCells(0).ColumnIndex = 0 Or dgvDetails.SelectedCells(0).ColumnIndex = 1 Then 'condition on column index for chart of acc code N customer
+            If e.ColumnIndex = 0 Or e.ColumnIndex = 1 Then 'condition on column index for chart of acc code N customer
                 ' IIf evaluates both arguments, so both lookups are read whichever one has a
                 ' value. The group code wins when it is not empty.
-                pclsAuditAdjustment.AuditAdjRetrieveDefaultCustLocAssetBusiness(IIf(cboInvestingCo.Text("Fin_Entity_Main_Code") <> "", cboInvestingCo.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code")), dgvDetails, dgvDetails.Rows(dgvDetails.SelectedCells(0).RowIndex).Cells(0).Tag)
+                pclsAuditAdjustment.AuditAdjRetrieveDefaultCustLocAssetBusiness(IIf(cboInvestingCo.Text("Fin_Entity_Main_Code") <> "", cboInvestingCo.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code")), dgvDetails, dgvDetails.Rows(e.RowIndex).Cells(0).Tag)
 
             End If
         End If
@@ -237,6 +237,7 @@ Public Class Trx_AuditAdjustment_Template
     Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
 
         sFinJournalTemplateCode = ""
+        intDeleteDirty = 0
         sUseRecuringFinTemplateCode = ""
         With pclsAuditAdjustmentTemplate
 
@@ -368,9 +369,10 @@ Public Class Trx_AuditAdjustment_Template
         ' Set before gf_CloseForm so that leaving the details tab during close does not prompt a
         ' second time. It is reset to 0 afterwards so normal tab switches prompt again.
         intClickTime = 1
-        ' A Yes answer saves and closes. mblnDirty is reset afterwards whatever the outcome.
-        If gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = False
+        ' A Yes answer saves and closes. mblnDirty is reset only on a No answer.
+        Dim dlgClose As DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
+        If dlgClose = DialogResult.No Then mblnDirty = False
         intClickTime = 0
     End Sub
 
@@ -439,14 +441,18 @@ Public Class Trx_AuditAdjustment_Template
             ' iCurRow is the summary row last loaded. It only moves within 0 to RowCount - 1, so
             ' the first row does not move up.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_AuditAdjTemplateCode").Value
                 sUseRecuringFinTemplateCode = ""
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = False
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -454,14 +460,18 @@ Public Class Trx_AuditAdjustment_Template
         Try
             ' The last summary row does not move down.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
+                Dim sPrevCode As String = sFinJournalTemplateCode
                 sFinJournalTemplateCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_AuditAdjTemplateCode").Value
                 sUseRecuringFinTemplateCode = ""
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinJournalTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = False
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -439,10 +439,12 @@ Public Class Trx_CF_SubGroupAcqDisp
         ' While iClickTime is 1, tabpDetails_Leave returns early, so closing does not also raise
         ' its save prompt.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            mblnDirty = clsData.Modified.No
         End If
-        mblnDirty = clsData.Modified.No
         iClickTime = 0
     End Sub
 
@@ -504,7 +506,7 @@ Public Class Trx_CF_SubGroupAcqDisp
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -521,7 +523,7 @@ Public Class Trx_CF_SubGroupAcqDisp
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -579,7 +581,7 @@ Public Class Trx_CF_SubGroupAcqDisp
                 pnlDetailBottom.Visible = True
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -616,6 +618,7 @@ Public Class Trx_CF_SubGroupAcqDisp
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
             Exit Sub
         Finally
             Me.Cursor = Cursors.Default

@@ -618,10 +618,12 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
         ' own save prompt.
         iClickTime = 1
         'Check dirty before close
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = clsData.Modified.NotDirty
         End If
-        mblnDirty = clsData.Modified.NotDirty
         iClickTime = 0
     End Sub
 
@@ -694,6 +696,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -711,6 +714,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -788,6 +792,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub btnRate_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRate.Click
@@ -842,6 +847,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Me.Cursor = Cursors.Default
             Application.DoEvents()

@@ -278,6 +278,7 @@ Public Class Trx_EffectiveCOA
                     Me.Cursor = Cursors.Default
                     System.Windows.Forms.Application.DoEvents()
                     SplashFrom.LoadingCircle1.Active = False
+                    gclsError.gf_ErrorHandler(ex)
                 End Try
             End If
         End With
@@ -311,6 +312,7 @@ Public Class Trx_EffectiveCOA
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -328,6 +330,7 @@ Public Class Trx_EffectiveCOA
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -397,7 +400,7 @@ Public Class Trx_EffectiveCOA
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 End Class

@@ -38,6 +38,7 @@ Public Class Trx_OCIDescription
 #Region "Add New Item"
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         sFinOtherDescriptionCode = ""
+        DeleteDirty = 0
         pclsOtherCategory.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         txtCode.Focus()
@@ -57,6 +58,7 @@ Public Class Trx_OCIDescription
                         .gf_IntializeForm(dgvSummary, cboSubCategory)
                         .gf_ClearForm(Me)
                         sFinOtherDescriptionCode = ""
+                        DeleteDirty = 0
                         mblnDirty = clsData.Modified.No
                         tabInfomation.SelectTab("tabpSummary")
                     End If
@@ -92,6 +94,7 @@ Public Class Trx_OCIDescription
                     .gf_IntializeForm(dgvSummary, cboSubCategory)
                     .gf_ClearForm(Me)
                     sFinOtherDescriptionCode = ""
+                    DeleteDirty = 0
                     txtCode.Focus()
                     mblnDirty = clsData.Modified.No
                 End If
@@ -105,12 +108,14 @@ Public Class Trx_OCIDescription
         ' ClickTime is 1 only while this handler runs, so tabpDetails_Leave skips its own save
         ' prompt instead of asking a second time as the form closes.
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             ' A Yes answer saves through the Save and Close path, which closes the form only when
             ' validation passes.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = clsData.Modified.No
         End If
-        mblnDirty = clsData.Modified.No
         ClickTime = 0
     End Sub
 
@@ -183,7 +188,7 @@ Public Class Trx_OCIDescription
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
@@ -196,6 +201,7 @@ Public Class Trx_OCIDescription
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region
@@ -276,8 +282,8 @@ Public Class Trx_OCIDescription
             tlbBsForm_ToolBarbtnSaveNNew_Click()
         Else
             pclsOtherCategory.gf_ClearForm(Me)
+            mblnDirty = clsData.Modified.No
         End If
-        mblnDirty = clsData.Modified.Yes
     End Sub
 #End Region
 

@@ -59,6 +59,7 @@ Public Class Trx_OtherCategory
         'Call when new record is selected
         'Initialized Variables
         sFinOtherCategoryCode = ""
+        DeleteDirty = 0
         pclsOtherCategory.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         txtCode.Focus()
@@ -106,6 +107,7 @@ Public Class Trx_OtherCategory
                         .gf_IntializeForm(Me.dgvSummary, Me.cboType)
                         .gf_ClearForm(Me)
                         sFinOtherCategoryCode = ""
+                        DeleteDirty = 0
                         mblnDirty = clsData.Modified.No 'Reset Form Dirty Flag after deletion
                         tabInfomation.SelectTab("tabpSummary")
 
@@ -143,6 +145,7 @@ Public Class Trx_OtherCategory
                     .gf_IntializeForm(Me.dgvSummary, Me.cboType)
                     .gf_ClearForm(Me)
                     sFinOtherCategoryCode = ""
+                    DeleteDirty = 0
                     txtCode.Focus()
                     mblnDirty = clsData.Modified.No 'Reset Form Dirty Flag after saving record
                 End If
@@ -156,13 +159,14 @@ Public Class Trx_OtherCategory
         ClickTime = 1
 
         ' On Yes the record is saved through SaveNClose, which closes only if validation passes.
-        ' On any other answer the form is left to gf_CloseForm.
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then
+        ' On any other answer the form is left to gf_CloseForm; only No clears the flag.
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = DialogResult.No Then
+            ' Reset only when the user chose not to save.
+            mblnDirty = clsData.Modified.No 'Reset Form Dirty Flag
         End If
-
-        ' Reset whatever the answer, so a later Leave or close sees no pending changes.
-        mblnDirty = clsData.Modified.No 'Reset Form Dirty Flag
         'After handle is finished, set the value back to 0
         ClickTime = 0
     End Sub
@@ -238,6 +242,7 @@ Public Class Trx_OtherCategory
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             'Since the field does not bound to database but it will still be updated even it is emty, hence this error will not get out
         End Try
     End Sub
@@ -247,7 +252,7 @@ Public Class Trx_OtherCategory
         'Purpose: Allow User to navigate DOWN in Form but within the filter view
         '---------------------------
         Try
-            ' Does nothing on the last row; a failed load is swallowed and iCurRow stays put, as
+            ' Does nothing on the last row; a failed load is reported and iCurRow stays put, as
             ' in NavigateUp.
             If iCurRow < Me.dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinOtherCategoryCode = Me.dgvSummary.dgvData.Rows.Item(iCurRow + 1).Cells(0).Value   'Read the new category code from the record
@@ -257,6 +262,7 @@ Public Class Trx_OtherCategory
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             'Since the field does not bound to database but it will still be updated even it is emty, hence this error will not get out
         End Try
     End Sub
@@ -332,8 +338,8 @@ Public Class Trx_OtherCategory
             Else
                 'When No, data is not saved, therefore all the datas inside will be clear
                 pclsOtherCategory.gf_ClearForm(Me)
+                mblnDirty = clsData.Modified.No 'Reset Form Dirty Flag
             End If
-            mblnDirty = clsData.Modified.Yes 'Set Form Dirty Flag
         End If
 
     End Sub

@@ -70,6 +70,7 @@ Public Class Trx_OtherSubCategory
 #Region " Summary Grid "
     Private Sub dgvSummary_labelAdd_Click() Handles dgvSummary.labelAdd_Click
         Me.sFinOtherSubCategoryCode = ""
+        Me.DeleteDirty = 0
         Call pclsOtherSubCategory.gf_ClearForm(Me)
         Me.tabInfomation.SelectTab("tabpDetails")
 
@@ -140,6 +141,7 @@ Public Class Trx_OtherSubCategory
                 Call pclsOtherSubCategory.gf_IntializeForm(Me.dgvSummary, Me.dgvSubCategory, cboMainCategory)
                 Call pclsOtherSubCategory.gf_ClearForm(Me)
                 Me.sFinOtherSubCategoryCode = ""
+                Me.DeleteDirty = 0
                 Me.mblnDirty = clsData.Modified.match
                 Me.tabInfomation.SelectTab("tabpSummary")
             End If
@@ -172,6 +174,7 @@ Public Class Trx_OtherSubCategory
                     Call pclsOtherSubCategory.gf_IntializeForm(Me.dgvSummary, Me.dgvSubCategory, cboMainCategory)
                     Call Me.pclsOtherSubCategory.gf_ClearForm(Me)
                     Me.sFinOtherSubCategoryCode = ""
+                    Me.DeleteDirty = 0
                     Me.txtCode.Focus()
                     Me.mblnDirty = clsData.Modified.match
                 End If
@@ -181,11 +184,13 @@ Public Class Trx_OtherSubCategory
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ClickTime = 1
-        If clsData.gf_CloseForm(Me, Me.mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, Me.mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            ' Runs only when the user chose not to save.
+            Me.mblnDirty = clsData.Modified.match
         End If
-        ' Runs whether or not the save succeeded.
-        Me.mblnDirty = clsData.Modified.match
         ClickTime = 0
     End Sub
 
@@ -239,7 +244,7 @@ Public Class Trx_OtherSubCategory
 
     Private Sub NavigateUp()
         Try
-            ' On the first row nothing happens. Any error is swallowed, and iCurRow then keeps its
+            ' On the first row nothing happens. Any error is reported, and iCurRow then keeps its
             ' old value.
             If iCurRow > 0 Then
                 Me.sFinOtherSubCategoryCode = Me.dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
@@ -249,7 +254,7 @@ Public Class Trx_OtherSubCategory
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -264,7 +269,7 @@ Public Class Trx_OtherSubCategory
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region
@@ -343,8 +348,8 @@ Public Class Trx_OtherSubCategory
             Else
                 Call pclsOtherSubCategory.gf_ClearForm(Me)
                 Call pclsOtherSubCategory.gf_IntializeForm(Me.dgvSummary, Me.dgvSubCategory, cboMainCategory)
+                Me.mblnDirty = clsData.Modified.match
             End If
-            Me.mblnDirty = clsData.Modified.nomatch
         End If
     End Sub
 End Class

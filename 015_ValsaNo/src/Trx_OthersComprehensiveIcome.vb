@@ -438,7 +438,7 @@ Public Class Trx_OthersComprehensiveIcome
 
         Try
             With pclsOthersComprehensiveIncome
-                ' Totals are recomputed only when the record loads. Exceptions are swallowed and
+                ' Totals are recomputed only when the record loads. Exceptions are reported and
                 ' the form is left as it was.
                 blnRetCode = .gf_RetrieveRecord(sFinCode, dgvSummary, dgvDetails, cboPercentageOfShareholding, _
                                                 cboEntity, cboInvestingCo, txtRemarks, txtOCINo, cboPeriod, lblPeriod, txtAggregate, _
@@ -449,6 +449,7 @@ Public Class Trx_OthersComprehensiveIcome
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -543,8 +544,9 @@ Public Class Trx_OthersComprehensiveIcome
         ' iClickTime is raised during the prompt so tabpDetails_Leave does not ask again, then
         ' cleared afterwards.
         iClickTime = 1
-        If clsData.gf_CloseForm(Me, mblnDirty) = DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = clsData.Modified.No
+        Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = DialogResult.Yes Then tlbBsForm_ToolBarbtnSaveNClose_Click()
+        If dlgClose = DialogResult.No Then mblnDirty = clsData.Modified.No
         iClickTime = 0
     End Sub
 
@@ -732,7 +734,7 @@ Public Class Trx_OthersComprehensiveIcome
 
     Private Sub NavigateUp()
         Try
-            ' iCurRow changes only after the record is retrieved. An exception is swallowed and
+            ' iCurRow changes only after the record is retrieved. An exception is reported and
             ' leaves the position where it was.
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
@@ -742,6 +744,7 @@ Public Class Trx_OthersComprehensiveIcome
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -756,6 +759,7 @@ Public Class Trx_OthersComprehensiveIcome
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -27,7 +27,7 @@ Partial Public Class Trx_SOCIEEntry
         Try
             If iCurRow > 0 Then
                 ' The code is read before the reload and iCurRow moves only afterwards, so a row
-                ' that fails to read leaves the position unchanged. Any exception is swallowed.
+                ' that fails to read leaves the position unchanged. Any exception is reported.
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_SOCIE_Code").Value
                 Call RetrieveFormData()
                 ' The reload fills controls, so the dirty flag is reset afterwards; moving to a
@@ -36,6 +36,7 @@ Partial Public Class Trx_SOCIEEntry
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     '=============================================================================
@@ -51,6 +52,7 @@ Partial Public Class Trx_SOCIEEntry
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region
@@ -249,7 +251,7 @@ Partial Public Class Trx_SOCIEEntry
     Public Sub RetrieveFormData()
         Try
             ' The progress display runs on a background thread. It is stopped by deactivating
-            ' SplashFrom.LoadingCircle1 at the end of the success path.
+            ' SplashFrom.LoadingCircle1 at the end of the success path and in the Catch.
             Dim thread As System.Threading.Thread = Nothing
             thread = New System.Threading.Thread(AddressOf BackgroundProcessBar)
             thread.Priority = Threading.ThreadPriority.Highest
@@ -326,6 +328,8 @@ Partial Public Class Trx_SOCIEEntry
             SplashFrom.LoadingCircle1.Active = False
             System.Windows.Forms.Application.DoEvents()
         Catch ex As Exception
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
             bIsLoadForm = False
 
         End Try

@@ -634,6 +634,7 @@ Public Class Trx_SOCIEEntry_Template
 #Region "dgvSummary"
     Private Sub dgvSummary_labelAdd() Handles dgvSummary.labelAdd_Click
         sFinTemplateCode = ""
+        iDeleteDirty = 0
         sUseRecuringFinTemplateCode = ""
         ' The reset runs with bIsLoadForm set so clearing and rebinding do not trigger grid
         ' cascades.
@@ -822,8 +823,9 @@ Public Class Trx_SOCIEEntry_Template
         ' intClickTime blocks tabpDetails_Leave from prompting while the close prompt is open. It
         ' is reset afterwards in case the user cancels.
         intClickTime = 1
-        If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then Call tlbBsForm_ToolBarbtnSaveNClose_Click()
-        mblnDirty = clsData.Modified.NoForm
+        Dim dlgClose As Windows.Forms.DialogResult = gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+        If dlgClose = Windows.Forms.DialogResult.No Then mblnDirty = clsData.Modified.NoForm
         intClickTime = 0
     End Sub
 
@@ -913,15 +915,19 @@ Public Class Trx_SOCIEEntry_Template
         Try
             ' Stops at the first row; iCurRow changes only after the record has been loaded.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinTemplateCode
                 sFinTemplateCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_SOCIE_Template_Code").Value
                 sUseRecuringFinTemplateCode = ""
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = clsData.Modified.NoForm
                 iCurRow = iCurRow - 1
                 tabSOCIE.SelectTab("tabpOCITranx")
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -929,15 +935,19 @@ Public Class Trx_SOCIEEntry_Template
         Try
             ' Stops at the last row of the summary grid.
             If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then
+                Dim sPrevCode As String = sFinTemplateCode
                 sFinTemplateCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_SOCIE_Template_Code").Value
                 sUseRecuringFinTemplateCode = ""
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinTemplateCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = clsData.Modified.NoForm
                 iCurRow = iCurRow + 1
                 tabSOCIE.SelectTab("tabpOCITranx")
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -452,10 +452,12 @@ Public Class Trx_SOPLInvtAdj
         iClickTime = 1
         ' Yes means the user wants to save first. iClickTime is 1 for the duration, so the details
         ' tab Leave does not ask again.
-        If clsData.gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then
+        Dim dlgClose As Windows.Forms.DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
+        If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+        ElseIf dlgClose = Windows.Forms.DialogResult.No Then
+            mblnDirty = Modified.NoChanged
         End If
-        mblnDirty = Modified.NoChanged
         iClickTime = 0
     End Sub
 
@@ -547,6 +549,7 @@ Public Class Trx_SOPLInvtAdj
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -570,6 +573,7 @@ Public Class Trx_SOPLInvtAdj
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -661,13 +665,14 @@ Public Class Trx_SOPLInvtAdj
     Private Sub RetrieveFormData()
         Try
             With pclsTrxSOPLInvtAdj
-                ' Totals are computed only when the record was found. Errors are swallowed,
+                ' Totals are computed only when the record was found. Errors are reported,
                 ' leaving whatever was already loaded.
                 If .gf_RetrieveRecord(sFinCode, dgvDetails, cboEntity, cboInvestingCo, dtpDate, txtRemarks, txtJournalNo, dgvSummary, cboPeriod, txtAggregate, cboAggregate, chkIsGroup) = True Then
                     pclsJournal.gf_TotalDebitCredit(dgvDetails, txtTotalDebit, txtTotalCredit, txtDiff)
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -818,6 +823,10 @@ Public Class Trx_SOPLInvtAdj
                 End If
             End With
         Catch ex As Exception
+            Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then
+                SplashFrom.LoadingCircle1.Active = False
+            End If
             gclsError.gf_ErrorHandler(ex, True)
             gf_LoadWizardResultBatch = ""
         End Try

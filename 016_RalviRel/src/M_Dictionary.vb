@@ -184,10 +184,9 @@ Public Class M_Dictionary
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Case Else
                 clearForm()
+                mblnDirty = Modified.No
 
         End Select
-
-        mblnDirty = Modified.Yes
 
     End Sub
 
@@ -277,9 +276,10 @@ Public Class M_Dictionary
             tlbBsForm_ToolBarbtnSaveNClose_Click()
             ' update the record info
 
-        End If
+        ElseIf intResponse = MsgBoxResult.No Then
 
-        mblnDirty = Modified.No
+            mblnDirty = Modified.No
+        End If
 
         iClickTime = 0
 
@@ -310,6 +310,7 @@ Public Class M_Dictionary
                     ' clear everything
                     clearForm()
                     sFinDictionaryCode = ""
+                    DeleteDirty = 0
 
                     ' exit form
                     mblnDirty = Modified.No
@@ -440,6 +441,7 @@ Public Class M_Dictionary
             Me.Cursor = Cursors.Default
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
     End Sub

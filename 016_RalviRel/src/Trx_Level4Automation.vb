@@ -90,6 +90,7 @@ Public Class Trx_Level4Automation
             Me.Cursor = Cursors.Default
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
     End Sub
@@ -125,6 +126,9 @@ Public Class Trx_Level4Automation
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
