@@ -149,7 +149,6 @@ Partial Public Class M_NTFS_TemplatePlan
             ClearForm()
 
             .gf_IntializeForm(dgvSummary)
-            iDeleteDirty = 0
             mblnDirty = Modified.clear
             tabInfomation.SelectTab("tabpSummary")
             txtTemplatePlanCode.Focus()

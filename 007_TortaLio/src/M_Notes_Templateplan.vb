@@ -156,7 +156,6 @@ Public Class M_Notes_TemplatePlan
                         If .gf_DeleteRecord(sFinCode, True, True, 0) Then
                             ClearForm()
                             .gf_IntializeForm(dgvSummary)
-                            DeleteDirty = 0
                             mblnDirty = clsData.Modified.blnFalse
                             tabInfomation.SelectTab("tabpSummary")
                             txtTemplatePlanCode.Focus()
