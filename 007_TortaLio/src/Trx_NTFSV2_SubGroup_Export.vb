@@ -136,18 +136,15 @@ Public Class Trx_NTFSV2_SubGroup_Export
                             thrProcessBar.Priority = System.Threading.ThreadPriority.Highest
                             thrProcessBar.IsBackground = True
                             thrProcessBar.Start()
-                            Try
                             If .gf_ExportTemplate(cboPeriod, cboGroup, txtDefaultLoc, txtFileName, _
                                                   chkDefaultName, chkAllTemplate, chkTemplatePlan, cboTemplate, _
                                                   cboConversionRule, Me.Name) = True Then
 
                                 gclsError.gf_ErrorHandler("ExportSuccess", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, False)
                             End If
-                            Finally
                             ' The splash animation is stopped whether or not the export reported
                             ' success.
                             SplashFrom.LoadingCircle1.Active = False
-                            End Try
                         End If
                     End If
                 End If
