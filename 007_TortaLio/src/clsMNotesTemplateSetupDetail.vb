@@ -225,20 +225,18 @@ Public Class clsMNotesTemplateSetupDetail
                                             objDt.Rows.Add(dRowAdd)
                                         Next
                                     End If
-
-                                    Dim aryTest() As DataRow
-                                    ' After the last code taken from the previous level, iIndex
-                                    ' moves on if the current level has rows. Otherwise it jumps
-                                    ' to 13, which ends the Do loop.
-                                    If ii = aryCode.Length - 1 Then
-                                        aryTest = objDt.Select("RowIndex='" & iIndex & "'")
-                                        If aryTest.Length > 0 Then
-                                            iIndex = (iIndex + 1)
-                                        Else
-                                            iIndex = 13
-                                        End If
-                                    End If
                                 Next
+
+                                Dim aryTest() As DataRow
+                                ' After the last code taken from the previous level, iIndex
+                                ' moves on if the current level has rows. Otherwise it jumps
+                                ' to 13, which ends the Do loop.
+                                aryTest = objDt.Select("RowIndex='" & iIndex & "'")
+                                If aryTest.Length > 0 Then
+                                    iIndex = (iIndex + 1)
+                                Else
+                                    iIndex = 13
+                                End If
 
                             Else
                                 iIndex = 13
@@ -429,17 +427,15 @@ Public Class clsMNotesTemplateSetupDetail
                                             objDt.Rows.Add(dRowAdd)
                                         Next
                                     End If
-
-                                    Dim aryTest() As DataRow
-                                    If ii = aryCode.Length - 1 Then
-                                        aryTest = objDt.Select("RowIndex='" & iIndex & "'")
-                                        If aryTest.Length > 0 Then
-                                            iIndex = (iIndex + 1)
-                                        Else
-                                            iIndex = 13
-                                        End If
-                                    End If
                                 Next
+
+                                Dim aryTest() As DataRow
+                                aryTest = objDt.Select("RowIndex='" & iIndex & "'")
+                                If aryTest.Length > 0 Then
+                                    iIndex = (iIndex + 1)
+                                Else
+                                    iIndex = 13
+                                End If
                             Else
                                 iIndex = 13
                             End If
