@@ -75,15 +75,15 @@ Public Class Rpt_Reports_ISTB
                     Application.DoEvents()
 
                 End If
-                ' Disposed whether or not validation passed.
-                l_LookUp.Dispose()
             End With
 
         Catch ex As Exception
             mdiMain.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
-            If l_LookUp IsNot Nothing Then l_LookUp.Dispose()
             MessageBox.Show(ex.Message)
+        Finally
+            ' Disposed whether or not validation passed or an exception was raised.
+            If l_LookUp IsNot Nothing Then l_LookUp.Dispose()
         End Try
 
     End Sub
