@@ -49,12 +49,6 @@ Partial Public Class Trx_Interco
         mblnDirty = Modified.Unchanged
         tabInfomation.SelectTab("tabpSummary")
         bIsFormLoad = False
-
-        ' The view permission is checked before any data is loaded and again once the form is
-        ' shown.
-        If gf_ValidateAllowViewForm("InterCoSetup", UserGroupId, False) = False Then
-            Me.Close()
-        End If
     End Sub
 
 
