@@ -31,18 +31,17 @@ Public Class W_CustomReport_Budget
             'Define datatable
             Call pclsWCustomReport.Datatable()
 
-            Dim bolValidateAllowView As Boolean
-            ' The access check runs after setup, or in the Catch when setup fails; if the user
-            ' group lacks budget setup rights, the form closes.
-            bolValidateAllowView = clsData.gf_ValidateAllowViewForm("BudgetRptSetup", clsData.UserGroupId, False)
-            If bolValidateAllowView = False Then
-                Me.Close()
-            End If
-
         Catch ex As Exception
             System.Windows.Forms.MessageBox.Show(ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
-            If clsData.gf_ValidateAllowViewForm("BudgetRptSetup", clsData.UserGroupId, False) = False Then Me.Close()
         End Try
+
+        Dim bolValidateAllowView As Boolean
+        ' The access check runs after setup, also when setup fails; if the user group lacks
+        ' budget setup rights, the form closes.
+        bolValidateAllowView = clsData.gf_ValidateAllowViewForm("BudgetRptSetup", clsData.UserGroupId, False)
+        If bolValidateAllowView = False Then
+            Me.Close()
+        End If
     End Sub
 
     Public Overrides Sub WizardSelection_ShowFromNext(ByVal sender As Object, ByVal e As EventArgs)

@@ -13,19 +13,18 @@ Partial Public Class W_CustomReport_List
             txtReportCode.Tag = ""
             txtReportName.Text = ""
             ' Field lengths are applied before the grids and combos are initialised. The rights
-            ' check runs last, after every field has been reset, or in the Catch when a step fails.
+            ' check runs last, after every field has been reset, also when a step fails.
             pclsWCustomReport.gf_SetMaxlength(Me, "Trx_Custom_Report_Main", Nothing)
             pclsWCustomReport.gf_IntializeForm(dgListReport, dgFormula, cboReportGroup, cboReportType, "")
             Me.rptPreview.RefreshReport()
             pclsWCustomReport.Datatable()
 
-            'Does the user has the right to edit/view this form?
-            If gf_ValidateAllowViewForm("CustomRptSetup", UserGroupId, False) = False Then Me.Close()
-
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "ObreRix")
-            If gf_ValidateAllowViewForm("CustomRptSetup", UserGroupId, False) = False Then Me.Close()
         End Try
+
+        'Does the user has the right to edit/view this form?
+        If gf_ValidateAllowViewForm("CustomRptSetup", UserGroupId, False) = False Then Me.Close()
     End Sub
 
     Private Sub cboReportGroup_DataCompleteBinding(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboReportGroup.DataCompleteBinding
