@@ -298,7 +298,6 @@ Public Class clsConnection
                         Dim o_FileStream As New System.IO.FileStream(strFileName, IO.FileMode.Open)
                         Using o_FileStream
                             dtsTmp.ReadXml(o_FileStream)
-                            o_FileStream.Close()
                         End Using
                         dtbTmp = dtsTmp.Tables(dtsTmp.Tables.IndexOf("FMerge_Instance"))
                         With dtbTmp
@@ -363,7 +362,6 @@ Public Class clsConnection
                             Dim o_FileStream As New System.IO.FileStream(strFileName, IO.FileMode.Open)
                             Using o_FileStream
                                 dtsTmp.ReadXml(o_FileStream)
-                                o_FileStream.Close()
                             End Using
                             dtbTmp = dtsTmp.Tables(dtsTmp.Tables.IndexOf("FMerge_Instance"))
                             With dtbTmp
@@ -420,7 +418,6 @@ Public Class clsConnection
                         Dim o_FileStream As New System.IO.FileStream(strFileName, IO.FileMode.Open)
                         Using o_FileStream
                             dtsTmp.ReadXml(o_FileStream)
-                            o_FileStream.Close()
                         End Using
                         dtbTmp = dtsTmp.Tables(dtsTmp.Tables.IndexOf("FMerge_Instance"))
                         With dtbTmp

@@ -1342,7 +1342,6 @@ Public MustInherit Class clsData
 
             Using fs
                 lSaveFormDefaultValueDS.ReadXml(fs)
-                fs.Close()
             End Using
 
             Dim dt As New DataTable
@@ -1400,7 +1399,6 @@ Public MustInherit Class clsData
             Dim fs As FileStream = New FileStream(sLocalXMLFile, FileMode.Open)
             Using fs
                 lSaveFormDefaultValueDS.ReadXml(fs)
-                fs.Close()
             End Using
 
         Catch ex As Exception
