@@ -350,7 +350,7 @@ ExitLine:
                     ' A three-letter extension pattern also matches longer extensions such as
                     ' .xlsx, so this exact check keeps .xlsx files out of this pass. The second
                     ' scan adds them, and without this check each one would be listed twice. The
-                    ' check is case-sensitive, so a file ending in .XLS is skipped here.
+                    ' check ignores case, so a file ending in .XLS is listed here too.
                     If String.Equals(aXlsFile.Extension, ".xls", StringComparison.OrdinalIgnoreCase) Then
                         sName = aXlsFile.Name
                         sExtName = aXlsFile.Extension
