@@ -310,7 +310,7 @@ Partial Public Class M_XBRL_Linkage_SOCIE
 
     ''' <summary>
     ''' iClickTime is 1 only while this handler runs. A Yes answer saves through Save &amp; Close;
-    ''' the dirty flag is cleared afterwards whatever the answer or save result.
+    ''' the dirty flag is cleared only on a No answer.
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         iClickTime = 1
