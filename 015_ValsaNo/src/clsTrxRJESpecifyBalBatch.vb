@@ -2169,8 +2169,8 @@ Public Class clsTrxRJESpecifyBalBatch
                                 ' Special characters are replaced the same way as in file names
                                 ' before matching.
                                 gs_ReplaceFileNameNotAllowSpecialChar(sFileName)
-                                sFileName = sFileName.ToLower
-                                Dim arrFilesDetail() As DataRow = dtbAllFiles.Select("FileNameNoExtWithSpace LIKE '% " & sFileName.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & sFileName.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & sFileName.Replace("'", "''") & " '")
+                                sFileName = sFileName.ToLower.Replace("'", "''")
+                                Dim arrFilesDetail() As DataRow = dtbAllFiles.Select("FileNameNoExtWithSpace LIKE '% " & sFileName & " %' OR FileNameNoExtWithSpace = ' " & sFileName & " ' OR FileNameNoExtWithSpace LIKE '% " & sFileName & " '")
                                 If arrFilesDetail.Length > 0 Then
                                     .Rows(iRow).Cells("FileName").Value = arrFilesDetail(0)("FileName")
                                     .Rows(iRow).Cells("Select").Value = True
@@ -2192,8 +2192,8 @@ Public Class clsTrxRJESpecifyBalBatch
                                 If arrFiles.Length > 0 Then
                                     sFileName = arrFiles(0)("Short_Description")
                                     gs_ReplaceFileNameNotAllowSpecialChar(sFileName)
-                                    sFileName = sFileName.ToLower
-                                    Dim arrFilesDetail() As DataRow = dtbAllFiles.Select("FileNameNoExtWithSpace LIKE '% " & sFileName.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & sFileName.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & sFileName.Replace("'", "''") & " '")
+                                    sFileName = sFileName.ToLower.Replace("'", "''")
+                                    Dim arrFilesDetail() As DataRow = dtbAllFiles.Select("FileNameNoExtWithSpace LIKE '% " & sFileName & " %' OR FileNameNoExtWithSpace = ' " & sFileName & " ' OR FileNameNoExtWithSpace LIKE '% " & sFileName & " '")
                                     If arrFilesDetail.Length > 0 Then
                                         .Rows(iRow).Cells("FileName").Value = arrFilesDetail(0)("FileName")
                                         iMatchRecord = iMatchRecord + 1

@@ -935,9 +935,9 @@ Public Class clsTrx_BatchImportMapping
                             If arydasRows.Length > 0 Then
                                 strEntityShortDesceiption = CStr(arydasRows(0).Item("Short_Description"))
                                 clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strEntityShortDesceiption)
-                                strEntityShortDesceiption = strEntityShortDesceiption.ToLower
+                                strEntityShortDesceiption = strEntityShortDesceiption.ToLower.Replace("'", "''")
                                 '' Changes based on case 0001122 - Validate falsely.
-                                arydasRows = dtaFile.Select("FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & strEntityShortDesceiption.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption.Replace("'", "''") & " '")
+                                arydasRows = dtaFile.Select("FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " %' OR FileNameNoExtWithSpace = ' " & strEntityShortDesceiption & " ' OR FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " '")
                                 If arydasRows.Length > 0 Then
                                     .Rows(intRow).Cells("FileName").Value = arydasRows(0).Item("FileName")
                                     .Rows(intRow).Cells("Select").Value = True
@@ -958,9 +958,9 @@ Public Class clsTrx_BatchImportMapping
                                 If arydasRows.Length > 0 Then
                                     strEntityShortDesceiption = CStr(arydasRows(0).Item("Short_Description"))
                                     clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strEntityShortDesceiption)
-                                    strEntityShortDesceiption = strEntityShortDesceiption.ToLower
+                                    strEntityShortDesceiption = strEntityShortDesceiption.ToLower.Replace("'", "''")
                                     '' Changes based on case 0001122 - Validate falsely.
-                                    arydasRows = dtaFile.Select("FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & strEntityShortDesceiption.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption.Replace("'", "''") & " '")
+                                    arydasRows = dtaFile.Select("FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " %' OR FileNameNoExtWithSpace = ' " & strEntityShortDesceiption & " ' OR FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " '")
                                     If arydasRows.Length > 0 Then
                                         .Rows(intRow).Cells("FileName").Value = arydasRows(0).Item("FileName")
                                         intCountMark = intCountMark + 1

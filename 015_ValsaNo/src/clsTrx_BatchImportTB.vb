@@ -1667,8 +1667,8 @@ Public Class clsTrx_BatchImportTB
 
                                 FMergeBusiness.clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strName)
 
-                                strName = strName.ToLower
-                                Dim drFiles As DataRow() = dtFileList.Select("FileNameNoExtWithSpace LIKE '% " & strName.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & strName.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & strName.Replace("'", "''") & " '")
+                                strName = strName.ToLower.Replace("'", "''")
+                                Dim drFiles As DataRow() = dtFileList.Select("FileNameNoExtWithSpace LIKE '% " & strName & " %' OR FileNameNoExtWithSpace = ' " & strName & " ' OR FileNameNoExtWithSpace LIKE '% " & strName & " '")
                                 If drFiles.Length > 0 Then
                                     .Rows(intRow).Cells("FileName").Value = drFiles(0)("FileName")
                                     .Rows(intRow).Cells("Select").Value = True
@@ -1692,8 +1692,8 @@ Public Class clsTrx_BatchImportTB
                                 If drShareholder.Length > 0 Then
                                     strName = drShareholder(0)("Short_Description")
                                     FMergeBusiness.clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strName)
-                                    strName = strName.ToLower
-                                    Dim drFiles As DataRow() = dtFileList.Select("FileNameNoExtWithSpace LIKE '% " & strName.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & strName.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & strName.Replace("'", "''") & " '")
+                                    strName = strName.ToLower.Replace("'", "''")
+                                    Dim drFiles As DataRow() = dtFileList.Select("FileNameNoExtWithSpace LIKE '% " & strName & " %' OR FileNameNoExtWithSpace = ' " & strName & " ' OR FileNameNoExtWithSpace LIKE '% " & strName & " '")
                                     If drFiles.Length > 0 Then
                                         .Rows(intRow).Cells("FileName").Value = drFiles(0)("FileName")
                                         iCalCount = iCalCount + 1

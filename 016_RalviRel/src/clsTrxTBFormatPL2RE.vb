@@ -1503,11 +1503,11 @@ Public Class clsTrxTBFormatPL2RE
                                 'Full Match
                                 strGroupEntitiesTBDesc = dr(0).Item("Short_Description")
                                 clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strGroupEntitiesTBDesc)
-                                strGroupEntitiesTBDesc = strGroupEntitiesTBDesc.ToLower
+                                strGroupEntitiesTBDesc = strGroupEntitiesTBDesc.ToLower.Replace("'", "''")
 
-                                dr = dtExcelFile.Select("FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc.Replace("'", "''") & " %'" & _
-                                                        " OR FileNameNoExtWithSpace = ' " & strGroupEntitiesTBDesc.Replace("'", "''") & " '" & _
-                                                        " OR FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc.Replace("'", "''") & " '")
+                                dr = dtExcelFile.Select("FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc & " %'" & _
+                                                        " OR FileNameNoExtWithSpace = ' " & strGroupEntitiesTBDesc & " '" & _
+                                                        " OR FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc & " '")
 
                                 ' The first matching file wins when several names contain the
                                 ' description.
@@ -1537,11 +1537,11 @@ Public Class clsTrxTBFormatPL2RE
                                     strGroupEntitiesTBDesc = dr(0).Item("Short_Description")
 
                                     clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strGroupEntitiesTBDesc)
-                                    strGroupEntitiesTBDesc = strGroupEntitiesTBDesc.ToLower
+                                    strGroupEntitiesTBDesc = strGroupEntitiesTBDesc.ToLower.Replace("'", "''")
 
-                                    dr = dtExcelFile.Select("FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc.Replace("'", "''") & " %'" & _
-                                                            " OR FileNameNoExtWithSpace = ' " & strGroupEntitiesTBDesc.Replace("'", "''") & " '" & _
-                                                            " OR FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc.Replace("'", "''") & " '")
+                                    dr = dtExcelFile.Select("FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc & " %'" & _
+                                                            " OR FileNameNoExtWithSpace = ' " & strGroupEntitiesTBDesc & " '" & _
+                                                            " OR FileNameNoExtWithSpace LIKE '% " & strGroupEntitiesTBDesc & " '")
 
 
 
