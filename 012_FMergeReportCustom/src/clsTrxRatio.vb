@@ -77,6 +77,7 @@ Public Class clsTrxRatio
             Dim btn As New DataGridViewButtonColumn
             With btn
                 .HeaderText = "Edit"
+                .Name = "Edit"
                 .Text = "Edit"
                 .UseColumnTextForButtonValue = True
                 .DataPropertyName = "Edit"
@@ -122,6 +123,7 @@ Public Class clsTrxRatio
                 .Columns.Add(btn)
                 .Columns("Edit").Width = 20
             End With
+            Return True
 
 
         Catch ex As Exception
@@ -163,6 +165,7 @@ Public Class clsTrxRatio
             cboTo.AddFormName = cboFrom.AddFormName
             cboFrom.AllowTextValidating = False
             cboTo.AllowTextValidating = False
+            Return True
 
         Catch ex As Exception
         End Try
