@@ -1015,6 +1015,7 @@ Public Class clsW_CustomReport
 
         Try
             _FileStream.Write(bytes, 0, bytes.Length)
+            gf_ExecuteExcel = True
         Catch ex As Exception
             Return False
         Finally
@@ -1179,6 +1180,7 @@ Public Class clsW_CustomReport
             End If
             ' Excel is released before the same file is read through OLE DB.
             gf_KillExcelProcess(xlApp, xlWorkBook)
+            xlApp = Nothing
 
             '--------------------------------- Get CustomReport Data From Excel ----------------------------------------
             If gf_ExcelConnection(ImportPath, "CustomReport$", dsExcel, LastRow, "G") Then
@@ -1273,7 +1275,7 @@ Public Class clsW_CustomReport
                             End If
                         ElseIf strParameterType = "DetailFormula" Then
                             dgCriteria.Rows(dgCriteria.RowCount - 2).Cells("ToRange").Value = IsDBStrNull(dtbl.Rows(Cont).Item(2).ToString)
-                            dgCriteria.Rows(dgCriteria.RowCount - 2).Cells("ToRange").Tag = IsDBStrNull(dtbl.Rows(Cont).Item(1).ToString)
+                            dgCriteria.Rows(dgCriteria.RowCount - 2).Cells("ToRange").Tag = IsDBStrNull(dtbl.Rows(Cont).Item(2).ToString)
                         End If
 
 
@@ -1330,6 +1332,9 @@ Public Class clsW_CustomReport
 
         Catch ex As Exception
             gf_ImportFromExcel = False
+            If xlApp IsNot Nothing Then
+                If xlWorkBook Is Nothing Then xlApp.Quit() Else gf_KillExcelProcess(xlApp, xlWorkBook)
+            End If
         End Try
 
     End Function
@@ -1817,7 +1822,7 @@ line:
                 alRange = New ArrayList
                 alCompare = New ArrayList
                 For Ctr = 0 To .Rows.Count - 1
-                    If .Rows(Ctr).Cells(0).Tag = "Detail" Then
+                    If .Rows(Ctr).Cells(0).Tag = "Detail" And Not clsExtended.IsDBStrNull(.Rows(Ctr).Cells(1).Value) = "" And Not clsExtended.IsDBStrNull(.Rows(Ctr).Cells(2).Value) = "" Then
                         iRow = Ctr
                         iFrom = CInt(.Rows(Ctr).Cells(1).Value)
                         iTo = CInt(.Rows(Ctr).Cells(2).Value)
@@ -1826,7 +1831,7 @@ line:
                         Next
 
                         For SubCtr = 0 To .Rows.Count - 1
-                            If .Rows(SubCtr).Cells(0).Tag = "Detail" Then
+                            If .Rows(SubCtr).Cells(0).Tag = "Detail" And Not clsExtended.IsDBStrNull(.Rows(SubCtr).Cells(1).Value) = "" And Not clsExtended.IsDBStrNull(.Rows(SubCtr).Cells(2).Value) = "" Then
                                 If Not SubCtr = iRow Then
                                     alCompare.Clear()
                                     For iSubCtr = 0 To arrCode.Length - 1
@@ -1858,7 +1863,7 @@ line:
                 For Ctr = 0 To .Rows.Count - 1
                     sRangeFrom = clsExtended.IsDBStrNull(.Rows(Ctr)("RangeFrom"))
                     sRangeTo = clsExtended.IsDBStrNull(.Rows(Ctr)("RangeTo"))
-                    If sRangeTo < sRangeFrom Then
+                    If Val(sRangeTo) < Val(sRangeFrom) Then
                         If dgCriteria.Rows.Count > 0 Then
                             For SubCtr = 0 To dgCriteria.Rows.Count - 1
                                 ' An extra-range error is shown on the Edit cell of the grid row
@@ -2187,6 +2192,9 @@ line:
                     gf_SaveRecord = False
                 End If
 
+            Else
+                clsConnection.gf_RollbackTrans()
+                gf_SaveRecord = False
             End If
 
 
@@ -2478,6 +2486,7 @@ line:
             gf_DeleteRecord = True
 
         Catch ex As Exception
+            clsConnection.gf_RollbackTrans()
             gf_DeleteRecord = False
         Finally
         End Try
