@@ -283,6 +283,7 @@ Public Class clsW_CustomReportSegment
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -423,11 +424,14 @@ Public Class clsW_CustomReportSegment
                             ' update path instead of inserting again.
                             txtReportCode.Tag = IIf(clsExtended.IsDBNumberNull(txtReportCode.Tag) > 0, paramReportID.Value, paramReportReturn.Value)
                             gf_CommitTrans()
+                            Exit Function
                         End If
                     End If
 
                 End If
             End If
+            gf_RollbackTrans()
+            gf_SaveRecord = False
 
         Catch ex As Exception
             ' Any exception undoes the whole save, including the audit row.
