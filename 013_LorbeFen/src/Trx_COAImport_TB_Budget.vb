@@ -211,6 +211,7 @@ Public Class Trx_COAImport_TB_Budget
                         TotalDBOB = .pgTotalDBOB
 
                         .ShowDialog()
+                        .Dispose()
                     End With
                 Else
                     pclsError.gf_ErrorHandler(strErrorDes, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
@@ -224,6 +225,7 @@ Public Class Trx_COAImport_TB_Budget
                         TotalCROB = .pgTotalCROB
                         TotalDBOB = .pgTotalDBOB
                         .ShowDialog()
+                        .Dispose()
                     End With
                 Else
                     pclsError.gf_ErrorHandler(strErrorDes, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
@@ -237,6 +239,7 @@ Public Class Trx_COAImport_TB_Budget
                         TotalCROB = .pgTotalCROB
                         TotalDBOB = .pgTotalDBOB
                         .ShowDialog()
+                        .Dispose()
                     End With
                 Else
                     pclsError.gf_ErrorHandler(strErrorDes, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
@@ -286,15 +289,18 @@ Public Class Trx_COAImport_TB_Budget
             ' separately built period lookup.
             pFrmBudgetCopy = New Trx_CopyBudgetPlan(cboEntity, cboPlan, pclsLookUpCBOPeriod)
 
-            With pFrmBudgetCopy
-                .StartPosition = FormStartPosition.CenterScreen
-                ' The period lookup is disposed once this modal dialog returns, so the copy form
-                ' must not use it after closing.
-                .ShowDialog()
-            End With
-
-            'Release the memory
-            pclsLookUpCBOPeriod.Dispose()
+            Try
+                With pFrmBudgetCopy
+                    .StartPosition = FormStartPosition.CenterScreen
+                    ' The period lookup is disposed once this modal dialog returns, so the copy form
+                    ' must not use it after closing.
+                    .ShowDialog()
+                End With
+            Finally
+                pFrmBudgetCopy.Dispose()
+                'Release the memory
+                pclsLookUpCBOPeriod.Dispose()
+            End Try
         End If
     End Sub
 
