@@ -150,7 +150,8 @@ Public Class Trx_CopyCurrentMonthly
 
 UserHasNoRights:
         Catch ex As Exception
-
+            ProgressBarCOA.Value = 0
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
