@@ -91,8 +91,6 @@ Partial Public Class W_BudgetProcessTB
                                     bSuccess = pclsWBudgetProcessTB.gf_ExecuteReport(sExportPath, chkMultiplePeriod)
                                 End If
                             End If
-                        Else
-                            Exit Sub
                         End If
 
                         ' DoEvents lets the cursor change be processed before the loading
