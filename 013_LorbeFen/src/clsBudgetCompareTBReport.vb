@@ -30,6 +30,7 @@ Public Class clsBudgetCompareTBReport
             End With
             gf_IntializeForm(cboPlanFrom)
             gf_IntializeForm(cboPlanTo)
+            Return True
         Catch ex As Exception
 
         End Try
@@ -47,7 +48,7 @@ Public Class clsBudgetCompareTBReport
                 .WhereClause = "Where GroupCode='" & intGroupId & "'"
                 .ReturnValue = "Description"
             End With
-
+            Return True
         Catch ex As Exception
         End Try
 
