@@ -83,6 +83,7 @@ Public Class clsBudgetPlanSetup
             End If
 
             gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strProcedure, lSqlParameter1, lSqlParameter)
+            Return True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -175,6 +176,7 @@ Public Class clsBudgetPlanSetup
             ' Only an insert passes the output parameter that receives the new key. An update
             ' passes Nothing in that slot.
             gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strProcedure, lSqlParameter, lSqlParameter1, lSqlParameter2, lSqlParameter3, lSqlParameter4, lSqlParameter6, IIf(sFinCode = "", lSqlParameter5, Nothing))
+            Return True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
