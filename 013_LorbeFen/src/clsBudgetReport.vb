@@ -250,6 +250,7 @@ Public Class clsBudgetReport
             FMergeBusiness.clsData.ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, dsReports, sSubTitle, sName, sParaView, sStrPeriod, sSubTitle))
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     ''' <summary>
@@ -382,6 +383,7 @@ Public Class clsBudgetReport
             FMergeBusiness.clsData.ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, dsReports, sSubTitle, sName, sParaView, sStrPeriod, sSubTitle))
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     ''' <param name="intBudgetType">1 - YTD
@@ -693,7 +695,7 @@ Public Class clsBudgetReport
             ' through @FinParent and @intBudgetRptGrp instead.
             pReportParamEntityCode.Value = cboEntity.Text("Fin_Entity_Main_Code")
             If cboGroup.Text("Fin_BudgetReportingCode") = "" Then
-                pReportParamParentId.Value = cboGroup.Text("Fin_Entity_Main_Code")
+                pReportParamParentId.Value = cboEntity.Text("Fin_Entity_Main_Code")
                 pReportParamBudgetGroupCode.Value = 0
             Else
                 pReportParamParentId.Value = 0
