@@ -247,8 +247,8 @@ ByRef lblFromPeriod As Label) As Boolean
                                 )
 
 
-        ' The Catch below is empty. Any failure in building parameters, loading data or opening
-        ' the report ends the method with no report and no message.
+        ' Any failure in building parameters, loading data or opening the report ends the method
+        ' with no report and is passed to the error handler.
         Try
 
             Dim dtsData As DataSet
@@ -417,6 +417,7 @@ ByRef lblFromPeriod As Label) As Boolean
                 gclsReport.gf_ExecuteReport(True, rptViewer, dtsData, strReportTitle, sTargetName, sReportName, sSelGroup, sDateRange)
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -567,9 +568,9 @@ ByRef lblFromPeriod As Label) As Boolean
             SP_Parameters_minusOthers.Value() = chkActualEqualBudget.Checked
 
             SP_Params_CustomDetailTotalOnly.Value() = chkCustomDetailTotalOnly.Checked
-            ' The condensed caption uses the PLReportTitle resource and the end date of the last
-            ' period of CurrentYear, not the period chosen in cboFromPeriod.
-            sDateRange = clsError.resourcesError.GetString("PLReportTitle") + " " + Format(CDate(pclsPeriod.gf_RetrieveRecord(CInt(clsExtended.gf_retrieveMaxPeriod(CurrentYear)), "EndDate")), "dd MMMM yyyy")
+            ' The condensed caption uses the BSReportTitle resource and the end date of the
+            ' period chosen in cboFromPeriod.
+            sDateRange = clsError.resourcesError.GetString("BSReportTitle") + " " + Format(CDate(pclsPeriod.gf_RetrieveRecord(SP_Parameters_ToPeriod.Value(), "EndDate")), "dd MMMM yyyy")
 
             If strBudgetView = "300" Then
                 strReportTitle = strReportTitle & " - Actual Only"
@@ -606,6 +607,7 @@ ByRef lblFromPeriod As Label) As Boolean
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
