@@ -266,6 +266,7 @@ Public Class clsCurrencyMonthly_Bugdet
                     End With
                 Next
             End With
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
