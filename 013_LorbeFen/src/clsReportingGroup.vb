@@ -416,6 +416,7 @@ VAL_1:
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
+            Return False
         End Try
 
     End Function
@@ -581,6 +582,7 @@ VAL_1:
 
                 If Not clsExtended.gf_AuditTrialInsert(sFormName, "", "", "", strFromValue, "", "", "", "", "", _
                                             "", "", "", "", "Delete", True, "") Then
+                    clsConnection.gf_RollbackTrans()
                     gf_DeleteRecord = False
                     Exit Function
                 End If
