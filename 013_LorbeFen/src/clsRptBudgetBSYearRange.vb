@@ -557,6 +557,7 @@ Public Class clsRptBudgetBSYearRange
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, dsData, strRptTitle, strDSName, strRptFileName, strRptEntity, strCriteria))
             Return
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -714,6 +715,8 @@ Public Class clsRptBudgetBSYearRange
             End If
 
         Catch ex As Exception
+            gf_Validate = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
