@@ -146,6 +146,7 @@ Public Class clsRptBudgetJr_RptGrp_OmittedErrorTrack
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 End Class
