@@ -346,8 +346,7 @@ Public Class clsRptBudgetYearRange
 #Region "Report"
     ''' <summary>
     ''' Builds the parameters for Finproc_Rpt_BudgetYearRange from the screen, picks the report
-    ''' layout by view and options, and shows the result. Any exception is swallowed, so a failure
-    ''' simply shows no report.
+    ''' layout by view and options, and shows the result. Any exception is passed to gclsError.
     ''' </summary>
     Public Sub gf_ProcessReportYearRange(ByRef MdiMain As Form, ByRef Rpt_Container As MelbeTor.Rpt_Container, ByRef cboFromYear As FMerge_LookUp, ByRef cboToYear As FMerge_LookUp, ByRef cboReportingPeriod As FMerge_LookUp, ByRef cboReportingPeriodLatestYr As FMerge_LookUp, ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef chkRemoveZero As CheckBox, ByRef chkShowDetail As CheckBox, ByRef cboLevel As FMerge_LookUp, ByRef rdYearToPeriod As RadioButton, ByRef intCustomize As Integer, ByRef chkPriorYear As CheckBox, ByRef chkPercentage As CheckBox, ByRef chkPreviousM As CheckBox, ByRef cboAdjustemntGroup As FMerge_LookUp, ByRef chkActualEqualBudget As CheckBox, ByRef cboView As FMerge_LookUp, ByRef intBudgetType As Integer, ByRef chkYearLeft As CheckBox, ByRef chkCustomDetailTotalOnly As System.Windows.Forms.CheckBox)
         Try
@@ -423,10 +422,10 @@ Public Class clsRptBudgetYearRange
             End If
             pParaCompanyId.Value = cboEntity.Text("Fin_Entity_Main_Code")
             ' Exactly one of @FinEntity and @intBudgetRptGrp is non-zero. Entity mode sends the
-            ' group combo's entity code with reporting group 0. Group mode sends entity 0 with the
+            ' chosen entity's code with reporting group 0. Group mode sends entity 0 with the
             ' reporting code.
             If cboGroup.Text("Fin_BudgetReportingCode") = "" Then
-                pParaEntityId.Value = cboGroup.Text("Fin_Entity_Main_Code")
+                pParaEntityId.Value = cboEntity.Text("Fin_Entity_Main_Code")
                 pParaBudgetRptGrp.Value = 0
             Else
                 pParaEntityId.Value = 0
@@ -522,6 +521,7 @@ Public Class clsRptBudgetYearRange
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, pDataset, sReportGroup, sReportFileName, sSSP_Name, sReportEntity, sHead))
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
