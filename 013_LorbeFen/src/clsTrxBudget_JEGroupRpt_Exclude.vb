@@ -97,7 +97,7 @@ Public Class clsTrxBudget_JEGroupRpt_Exclude
             dgListing.Columns(0).HeaderText = "Reporting Group"
             dgListing.Columns(0).Tag = "Fin_BudgetReportingCode"
             dgListing.Columns(0).Name = "Group"
-            dgListing.Columns(0).Width = Len(dgListing.Columns(0).HeaderText)
+            dgListing.Columns(0).Width = Len(dgListing.Columns(0).HeaderText) * 20
 
             dgListing.Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
             dgListing.Columns(1).HeaderText = "Journal No"
@@ -814,6 +814,7 @@ Public Class clsTrxBudget_JEGroupRpt_Exclude
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
 
@@ -844,6 +845,8 @@ Public Class clsTrxBudget_JEGroupRpt_Exclude
                                     .Rows(i).Visible = False
                                 End If
                             Else
+                                If sCheckGrpCode = "" And sCheckJrCode = "" Then .Rows(i).Visible = True
+
                                 If sCheckGrpCode <> "" Then
                                     If clsExtended.IsDBStrNull(.Rows(i).Cells("Group").Tag) = sCheckGrpCode Then
                                         .Rows(i).Visible = True
