@@ -62,13 +62,14 @@ Public Class clsTrxCOAImportBudgetTBCountryAssets
             End With
 
             ' Both sides are compared exactly, with no rounding tolerance.
-            If (TotalDebit - TotalCredit) <> CDbl(sDebit) - CDbl(sCredit) Then
+            If (TotalDebit - TotalCredit) <> CDec(sDebit) - CDec(sCredit) Then
                 gclsError.gf_ErrorHandler("InvalidDebitAmount", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
                 gf_Validate = False
                 Exit Function
             End If
             gf_Validate = gf_Validate
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
@@ -252,7 +253,7 @@ Public Class clsTrxCOAImportBudgetTBCountryAssets
     ''' </summary>
     Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
-            SaveSummaryRecord(sImportCode, dgvDetails)
+            gf_SaveRecord = SaveSummaryRecord(sImportCode, dgvDetails)
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
