@@ -69,6 +69,7 @@ Public Class clsTrxCOAImportBudgetTBCountryCustomer
                 gf_Validate = gf_Validate
             End If
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
@@ -272,8 +273,7 @@ Public Class clsTrxCOAImportBudgetTBCountryCustomer
         Try
 
 
-            ' The result of SaveSummaryRecord is not passed back from here.
-            SaveSummaryRecord(sImportCode, dgvDetails)
+            gf_SaveRecord = SaveSummaryRecord(sImportCode, dgvDetails)
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
