@@ -78,6 +78,7 @@ Public Class clsTrxCOAImportBudgetTBIndustries
             End With
 
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
@@ -316,7 +317,7 @@ Public Class clsTrxCOAImportBudgetTBIndustries
 
         Try
 
-            SaveSummaryRecord(sImportCode, dgvDetails)
+            gf_SaveRecord = SaveSummaryRecord(sImportCode, dgvDetails)
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
