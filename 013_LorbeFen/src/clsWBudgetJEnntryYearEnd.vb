@@ -60,6 +60,7 @@ Public Class clsWBudgetJEnntryYearEnd
             clsExtended.gf_retrieveLookUpPeriod(cboPeriod, "")
             lblFromPeriod.Text = pgTransactionYearType
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -544,6 +545,7 @@ Public Class clsWBudgetJEnntryYearEnd
                 gf_Validate = True
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
     End Function
