@@ -328,7 +328,7 @@ Public Class clsWBudgetProcessTB
                         With ds.Tables(0)
                             For intCounter = 0 To .Rows.Count - 1
                                 Application.DoEvents()
-                                If IsDBStrNull(lExcelDataset.Tables(0).Rows(intCounter).Item(0).ToString) <> "" Then
+                                If IsDBStrNull(.Rows(intCounter).Item(0).ToString) <> "" Then
                                     pgAccSource.Value = IsDBStrNull(.Rows(intCounter).Item(0))
                                     pgDebit.Value = IsDBNumberNull(.Rows(intCounter).Item(noDebit)) ' Debit
                                     pgCredit.Value = IsDBNumberNull(.Rows(intCounter).Item(noCredit)) ' Credit
@@ -726,10 +726,10 @@ Public Class clsWBudgetProcessTB
                 If CopyTB = True Then
                     gf_retrieveBudgetCurrency(cboEntity, txtCurClosingRate, txtCurClosingRate1, txtCurRate1, cboPeriod, "Closing")
                     gf_retrieveBudgetCurrency(cboEntity, txtCurRate, txtCurClosingRate1, txtCurRate1, cboPeriod, "Average")
-                    gf_RetrieveImportRate(cboEntity, cboPeriod, "BS", cboPlan, prmBSCurExchangeRate)
-                    gf_RetrieveImportRate(cboEntity, cboPeriod, "PL", cboPlan, prmPLCurExchangeRate)
                     prmPLCurExchangeRate.Value = txtCurRate.Text
                     prmBSCurExchangeRate.Value = txtCurClosingRate.Text
+                    gf_RetrieveImportRate(cboEntity, cboPeriod, "BS", cboPlan, prmBSCurExchangeRate)
+                    gf_RetrieveImportRate(cboEntity, cboPeriod, "PL", cboPlan, prmPLCurExchangeRate)
                     If bIsReversal = True Then
                         sReverseJournalNo = "0"
                         sReverseJournalNo = gf_RetrieveEXJournalNo(cboEntity, cboPeriod.Text("Fin_Period_Code"), "EX", cboPlan)
@@ -918,8 +918,8 @@ Public Class clsWBudgetProcessTB
                 prmTrx_Date.Value = gf_SearchDate(prmPeriod.Value)
                 If CopyTB = True Then
                     gf_retrieveBudgetCurrency(cboEntity, txtCurRate, txtCurClosingRate1, txtCurRate1, cboPeriod, "Average")
-                    gf_RetrieveImportRate(cboEntity, cboPeriod, "PL", cboPlan, prmPLCurExchangeRate)
                     prmPLCurExchangeRate.Value = txtCurRate.Text
+                    gf_RetrieveImportRate(cboEntity, cboPeriod, "PL", cboPlan, prmPLCurExchangeRate)
                     If bIsReversal = True Then
                         sReverseJournalNo = "0"
                         sReverseJournalNo = gf_RetrieveEXJournalNo(cboEntity, cboPeriod.Text("Fin_Period_Code"), "EX2", cboPlan)
@@ -1035,7 +1035,7 @@ Public Class clsWBudgetProcessTB
                    "      M_Year.FiscalYear='" & CurrentYear & "' AND " &
                    "      M_Period.Fin_Period_Code>'" & Replace(sPeriodCode, "'", "''") & "'"
             dsNextPeriod = gf_ExecuteDataset(sSql)
-            If dsNextPeriod.Tables(0).Rows.Count > 0 Then
+            If dsNextPeriod.Tables(0).Rows.Count > 0 AndAlso Not IsDBNull(dsNextPeriod.Tables(0).Rows(0).Item("MaxFinPeriodCode")) Then
                 sSql = "SELECT * FROM Trx_TBImport_Budget WITH (NOLOCK) WHERE GroupCode='" & intGroupId & "'AND " &
                   "      ISNULL(EntityCode,0)=ISNULL('" & Replace(sEntityCode, "'", "''") & "',0) AND " &
                   "ISNULL(SubGroupCode,0)=ISNULL('0',0) AND " &
@@ -1131,7 +1131,8 @@ Public Class clsWBudgetProcessTB
                 End If
             End If
         Catch ex As Exception
-
+            gf_CheckMultiPeriod = False
+            gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
     ''' <summary>
@@ -1187,6 +1188,8 @@ Public Class clsWBudgetProcessTB
                 adapter.Fill(lDataset, "ImportTable")
                 connection.Close()
             Else
+                ExcelConnectionMP = False
+                gclsError.gf_ErrorHandler("InvalidIncorrectFile", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
             End If
 
         Catch exError As Exception
@@ -1325,6 +1328,11 @@ Public Class clsWBudgetProcessTB
                         gf_Validate = False
                     End If
 
+                    If gf_Validate(ErrorProvider, txtLocation) = False Then
+                        gf_Validate = False
+                        Exit Function
+                    End If
+
                     If cboPeriod.Text = "" Then
                         ErrorProvider.SetError(cboPeriod, clsError.resourcesError.GetString("PeriodBlank"))
                         gf_Validate = False
@@ -1345,11 +1353,6 @@ Public Class clsWBudgetProcessTB
                         gf_Validate = False
                     End If
 
-                    If gf_Validate(ErrorProvider, txtLocation) = False Then
-                        gf_Validate = False
-                        Exit Function
-                    End If
-
                     If Not txtCurRate.Text > 0 Then
                         ErrorProvider.SetError(txtCurRate, clsError.resourcesError.GetString("InvalidForex"))
                         gf_Validate = False
@@ -1357,6 +1360,8 @@ Public Class clsWBudgetProcessTB
 
             End Select
         Catch iex As Exception
+            gf_Validate = False
+            gclsError.gf_ErrorHandler(iex, True)
         End Try
     End Function
 
@@ -1592,7 +1597,7 @@ Public Class clsWBudgetProcessTB
 
                         ' Only the upper bound is checked: 9,999,999,999,999.99 passes, and
                         ' 10,000,000,000,000 or more is rejected.
-                        If IsDBStrNull(.Rows(iCount)(2)) >= 10000000000000 Then
+                        If IsNumeric(.Rows(iCount)(2)) AndAlso IsDBStrNull(.Rows(iCount)(2)) >= 10000000000000 Then
                             gclsError.gf_ErrorHandler("Invalid Value,Please enter value less than 13 digits, " & Chr(13) & Chr(10) & "at row " & iCount + 2 & " in Debit", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                             pf_ImportCOAExcelValidation = False
                             Exit Function
@@ -1600,7 +1605,7 @@ Public Class clsWBudgetProcessTB
                     End If
                     If IsDBStrNull(.Rows(iCount)(3)) <> "" Then
 
-                        If IsDBStrNull(.Rows(iCount)(3)) >= 10000000000000 Then
+                        If IsNumeric(.Rows(iCount)(3)) AndAlso IsDBStrNull(.Rows(iCount)(3)) >= 10000000000000 Then
                             gclsError.gf_ErrorHandler("Invalid Value,Please enter value less than 13 digits, " & Chr(13) & Chr(10) & "at row " & iCount + 2 & " in Credit", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                             pf_ImportCOAExcelValidation = False
                             Exit Function
