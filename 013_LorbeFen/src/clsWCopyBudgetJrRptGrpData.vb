@@ -354,7 +354,7 @@ Public Class clsWCopyBudgetJrRptGrpData
 
 ExitProcedure:
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
