@@ -626,9 +626,9 @@ Partial Public Class clsImport
     End Function
 
     ''' <summary>
-    ''' No leftover drop runs first here, so Trx_Associate_TBImport_Restore must not already exist
-    ''' when this starts. If it does, CREATE TABLE throws and the Catch drops the tables and returns
-    ''' False.
+    ''' Staging tables left by an earlier run are dropped first, so CREATE TABLE does not fail on a
+    ''' table that already exists. If CREATE TABLE still throws, the Catch drops the tables and
+    ''' returns False.
     ''' </summary>
     Private Function pf_Associate(ByRef lDataSet As DataSet) As Boolean
         Dim lDs As New DataSet
@@ -646,6 +646,12 @@ Partial Public Class clsImport
                     dtAssociate = .Tables.Item(.Tables.IndexOf("Trx_Associate_TBImport"))
                 End If
             End With
+
+            lArrStrColName = "SELECT * FROM sys.tables WITH (NOLOCK) WHERE Name IN ('Trx_Associate_TBImport_Restore', 'M_Entity_Main_Restore', 'M_Period_Restore', 'M_COA_LevelFour_Restore', " & _
+                             "               'Trx_Investing_Company_Restore')"
+
+            lDs = gf_ExecuteDataset(lArrStrColName)
+            gf_DropData(lDs)
 
             lArrStrColName = "CREATE TABLE Trx_Associate_TBImport_Restore(Fin_Ass_TBImport_Code Fin_Code_Int NULL, GroupCode Fin_Code_Int NULL, EntityCode Fin_Code_Int NULL, Fin_Period_Code Fin_Code_Int NULL, " & _
                              "Trx_Date DATETIME NULL, AssociateType Fin_Code_NvarChar NULL, AccSource Fin_Description NULL, Debit Fin_Value NULL, Credit Fin_Value NULL, Forex_Rate Fin_Currency NULL, Forex_Debit Fin_Value NULL, Forex_Credit Fin_Value NULL, " & _
