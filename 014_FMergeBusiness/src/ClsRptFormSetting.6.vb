@@ -114,7 +114,7 @@ Partial Public Class clsRptFormSetting
             ' "Select" and "Fin_CustomReport" names, the cleared detail table and the form name.
             gf_SaveDataTableDetail(dgReportList, "Select", dtDetail, sFormName, "Fin_CustomReport")
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -187,7 +187,7 @@ Partial Public Class clsRptFormSetting
             End With
             gf_SaveDataTableDetail(dgReportList, "Select", dtDetail, sFormName, "Fin_CustomReport")
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -257,7 +257,7 @@ Partial Public Class clsRptFormSetting
             End With
             gf_SaveDataTableDetail(dgReportList, "Select", dtDetail, sFormName, "Fin_CustomReport")
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -323,7 +323,7 @@ Partial Public Class clsRptFormSetting
             End With
             gf_SaveDataTableDetail(dgReportList, "Select", dtDetail, sFormName, "Fin_CustomReport")
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
