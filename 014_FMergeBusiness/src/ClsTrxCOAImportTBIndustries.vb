@@ -58,6 +58,7 @@ Public Class clsTrxCOAImportTBIndustries
             End If
             gf_Validate = gf_Validate
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
@@ -392,8 +393,8 @@ Public Class clsTrxCOAImportTBIndustries
 
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sProcedureName, prmFinGroup, prmFinEntity, prmFinCOACode, prmMinFinPeriodCode, prmFinPeriodCode, prmFinCurrenYearCode, prmImportCode, prmSegType, prmDebit, prmCredit, prmRate, prmFDebit, prmFCredit)
 
-            sDebit = prmDebit.Value
-            sCredit = prmCredit.Value
+            sDebit = clsExtended.IsDBNumberNull(prmDebit.Value)
+            sCredit = clsExtended.IsDBNumberNull(prmCredit.Value)
             sRate = clsExtended.IsDBNumberNull(prmRate.Value)
             sForexDebit = clsExtended.IsDBNumberNull(prmFDebit.Value)
             sForexCredit = clsExtended.IsDBNumberNull(prmFCredit.Value)
@@ -406,7 +407,7 @@ Public Class clsTrxCOAImportTBIndustries
 
     Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
-            Call SaveSummaryRecord(sImportCode, dgvDetails)
+            gf_SaveRecord = SaveSummaryRecord(sImportCode, dgvDetails)
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
