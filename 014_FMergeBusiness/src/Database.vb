@@ -56,8 +56,8 @@ Public Class clsCOA_LevelFive
                 .Columns("AccSource").HeaderText = "Accounts Code"
                 .Columns("Description").HeaderText = "Description"
 
-                .Columns("EnDesc").Width = 20
-                .Columns("AccSource").Width = 10
+                .Columns("EnDesc").Width = 150
+                .Columns("AccSource").Width = 90
                 .Columns("Description").Width = 250
             End With
         Catch ex As Exception
