@@ -74,6 +74,7 @@ Public Class clsTrxCOAMapDetailsCountryCustomer
             gf_Validate = gf_Validate
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -149,6 +150,7 @@ Public Class clsTrxCOAMapDetailsCountryCustomer
 
             ' This must follow the column setup because it writes the Select and Inactive cells.
             pf_RetrieveDefaultCustomerLocationSegment(sCOAMapCode, subEntityCode, dgvCountry, sFinCOACode)
+            gf_RetrieveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
@@ -164,15 +166,13 @@ Public Class clsTrxCOAMapDetailsCountryCustomer
             Dim Row_Index As Integer
 
 
-            ' This writes the chosen account onto the mapping row, so the join below filters on
-            ' the new Fin_COA_Code.
-            gf_ExecuteDataset("UPDATE Trx_COAMap SET Fin_COA_Code='" & pf_EscapeSqlText(sFinCOACode) & "' WHERE Trx_COAMap.COAMap_Code = '" & pf_EscapeSqlText(sCOAMapCode) & "'")
-
+            ' The saved rows are matched by mapping code only, so they still show when another
+            ' account is chosen.
             SSQL = "SELECT Trx_COAMap_Details_Country_Location.* " &
                     "FROM Trx_COAMap WITH (NOLOCK) INNER JOIN Trx_COAMap_Details_Country_Location WITH (NOLOCK) ON " &
                      "     Trx_COAMap.COAMap_Code = Trx_COAMap_Details_Country_Location.COAMap_Code " &
                     "WHERE GroupCode = '" & pf_EscapeSqlText(gCompanyCode) & "' AND EntityCode ='" & pf_EscapeSqlText(FinEntityCode) & "' AND " &
-                    "      Fin_COA_Code='" & pf_EscapeSqlText(sFinCOACode) & "' AND Trx_COAMap.COAMap_Code = '" & pf_EscapeSqlText(sCOAMapCode) & "'"
+                    "      Trx_COAMap.COAMap_Code = '" & pf_EscapeSqlText(sCOAMapCode) & "'"
             DsCountry = gf_ExecuteDataset(SSQL)
 
             ' A grid row is ticked only when a saved detail row has the same country code.
@@ -301,6 +301,7 @@ Public Class clsTrxCOAMapDetailsCountryCustomer
             Next
 
             gf_CommitTrans()
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gf_RollbackTrans()
