@@ -110,7 +110,7 @@ Public Class clsUserLoginTool
             ' LEFT JOINs keep sessions whose user or company file has no match. The ISNULL
             ' defaults (0, '' and '-') are reversed by gf_DeleteRecord so its WHERE clause
             ' matches the same row.
-            sSQLSTR = "SELECT ISNULL(B.LoginId,0) AS LoginId, ISNULL(LogInKey,'') AS LogInKey, " & _
+            sSQLSTR = "SELECT ISNULL(A.LoginId,0) AS LoginId, ISNULL(LogInKey,'') AS LogInKey, " & _
                       "ISNULL(B.UserLogin,'-') AS UserLogin, " & _
                       "       ISNULL(B.UserName,'-') AS UserName, " & _
                       "ISNULL(CAST(A.GroupCode AS NVARCHAR(50)),'-') AS GroupCode, " & _
@@ -182,8 +182,11 @@ Public Class clsUserLoginTool
                        "AND       ISNULL(LogInKey,'') = '" & sLogIn & "'"
 
             gf_ExecuteDataset(sSQLSTR)
+            gf_DeleteRecord = True
 
         Catch ex As Exception
+            gf_DeleteRecord = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
@@ -468,9 +471,9 @@ Public Class clsUserUtility
                                 End If
                             End If
                         Else
-                            ' An unchecked row removes the access row for the group currently
-                            ' shown in the Group cell, for the current company file only.
-                            dsUserUtilityUpdate = gf_ExecuteDataset("DELETE FROM M_UserGroup_Access WHERE Fin_UserGroupCode='" & IsDBNumberNull(.Rows(iRowIndex).Cells("Group").Value) & "'" & _
+                            ' An unchecked row removes the access row for the group captured
+                            ' at load time, for the current company file only.
+                            dsUserUtilityUpdate = gf_ExecuteDataset("DELETE FROM M_UserGroup_Access WHERE Fin_UserGroupCode='" & arrUser(iRowIndex) & "'" & _
                                                                         "AND GroupCode='" & gCompanyCode & "' AND LoginId='" & IsDBNumberNull(.Rows(iRowIndex).Cells("LoginId").Value) & "' ")
                         End If
                     Next
