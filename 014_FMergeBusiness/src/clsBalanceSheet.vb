@@ -288,6 +288,7 @@ Public Class clsBalanceSheet
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -396,6 +397,7 @@ Public Class clsBalanceSheet
 
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, DS_Temp_Rpt_QuanliyingSummary, ReportTitle, Dsname, ReportName, ReportPath, DateRange))
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -502,6 +504,7 @@ Public Class clsBalanceSheet
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -613,6 +616,7 @@ Public Class clsBalanceSheet
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -709,6 +713,7 @@ Public Class clsBalanceSheet
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -809,6 +814,7 @@ Public Class clsBalanceSheet
 
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, DS_Temp_Rpt_QuanliyingSummary, ReportTitle, Dsname, ReportName, ReportPath, DateRange))
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -883,6 +889,8 @@ Public Class clsBalanceSheet
             End If
 
         Catch ex As Exception
+            gf_Validate = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
