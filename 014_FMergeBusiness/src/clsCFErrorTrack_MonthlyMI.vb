@@ -215,7 +215,7 @@ Public Class clsCFErrorTrack_MonthlyMI
 
             ds = clsConnection.gf_ExecuteDataset(strSql)
             With ds.Tables(0)
-                If .Rows.Count > 0 Then
+                If .Rows.Count > 0 AndAlso Not IsDBNull(.Rows(0).Item("Fin_Entity_Main_Code")) Then
                     cboFromEntity.Text = cboFromEntity.ReturnID(CStr(.Rows(0).Item("Fin_Entity_Main_Code")), "Fin_Entity_Main_Code")
                 End If
             End With
@@ -229,7 +229,7 @@ Public Class clsCFErrorTrack_MonthlyMI
             ds.Dispose()
             ds = clsConnection.gf_ExecuteDataset(strSql)
             With ds.Tables(0)
-                If .Rows.Count > 0 Then
+                If .Rows.Count > 0 AndAlso Not IsDBNull(.Rows(0).Item("Fin_Entity_Main_Code")) Then
                     cboToEntity.Text = cboToEntity.ReturnID(CStr(.Rows(0).Item("Fin_Entity_Main_Code")), "Fin_Entity_Main_Code")
                 End If
             End With
