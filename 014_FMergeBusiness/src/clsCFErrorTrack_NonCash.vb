@@ -125,7 +125,7 @@ Public Class clsCFErrorTrack_NonCash
                 End If
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -292,7 +292,7 @@ Public Class clsCFErrorTrack_Transfer
                 End If
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
