@@ -314,6 +314,7 @@ Public Class clsCOA_LevelFour
             'start of save user information to database
 
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, stProcedureName, TotalParam)
+            gf_SaveRecord = True
 
             'end save user information to database
 
