@@ -225,7 +225,11 @@ Partial Public Class clsCashFlowStatement
             End With
 
             dgvSummary.dgvData.ResumeLayout()
+            Return True
         Catch ex As Exception
+            dgvSummary.dgvData.ResumeLayout()
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
