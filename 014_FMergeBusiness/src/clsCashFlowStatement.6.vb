@@ -291,6 +291,8 @@ Partial Public Class clsCashFlowStatement
             dsCF.Dispose()
             dsCF = gf_ExecuteDataset(sSQL)
 
+            dgvMIAcqDisp.Rows.Clear()
+
             With dsCF
                 If .Tables.Count > 0 Then
                     With .Tables(0)
@@ -425,6 +427,7 @@ Partial Public Class clsCashFlowStatement
             gf_ComputeTotalForex(txtTBForex, txtCashFlowForex, txtForexTotal, txtCashFlowSubGroupForex)
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
