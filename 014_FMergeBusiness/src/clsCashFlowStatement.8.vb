@@ -81,7 +81,8 @@ Partial Public Class clsCashFlowStatement
                                       "AND Fin_Period_Code = '" & cboPeriod.Text("Fin_Period_Code") & "'"
                             Dim dRowView() As DataRow = .Select(sFilter)
                             If dRowView.Length > 0 Then
-                                dgvCashFlowMovement.Rows.Add(.Rows.Count)
+                                dgvCashFlowMovement.Rows.Clear()
+                                dgvCashFlowMovement.Rows.Add(dRowView.Length)
                                 With dgvCashFlowMovement
                                     For i = 0 To dRowView.Length - 1
                                         With .Rows(i)
@@ -109,7 +110,8 @@ Partial Public Class clsCashFlowStatement
                                       "AND Fin_Period_Code = '" & cboPeriod.Text("Fin_Period_Code") & "'"
                             Dim dRowView() As DataRow = .Select(sFilter)
                             If dRowView.Length > 0 Then
-                                dgvTransferInOut.Rows.Add(.Rows.Count)
+                                dgvTransferInOut.Rows.Clear()
+                                dgvTransferInOut.Rows.Add(dRowView.Length)
                                 With dgvTransferInOut
                                     For i = 0 To dRowView.Length - 1
                                         With .Rows(i)
