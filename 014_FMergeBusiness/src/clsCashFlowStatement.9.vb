@@ -132,7 +132,7 @@ Partial Public Class clsCashFlowStatement
             dtExportRecon.Rows.Add(drNewRow5)
 
             drNewRow23 = dtExportRecon.NewRow
-            drNewRow23("RowCode") = 8
+            drNewRow23("RowCode") = 7
             drNewRow23("SectionArea") = "D"
             drNewRow23("Description") = "Non-Cash, Finance & Investment (Income)/Expenses Items - Data"
             drNewRow23("DetailAmt") = txtReconciliationNonCash.Text
@@ -154,10 +154,8 @@ Partial Public Class clsCashFlowStatement
             drNewRow25("SectionArea") = ""
             drNewRow25("Description") = ""
             drNewRow25("DetailAmt") = ""
-            ' The False argument converts to 0 digits after the decimal point, so this subtotal is
-            ' shown as a whole number. For example, 85.6 is shown as 86, while the detail rows
-            ' above keep the text-box formatting.
-            drNewRow25("TotalAmt") = FormatNumber(dblRecon, False)
+            ' With no digit count given, the regional default number of decimals is used.
+            drNewRow25("TotalAmt") = FormatNumber(dblRecon)
             drNewRow25("RType") = "Dotted"
             dtExportRecon.Rows.Add(drNewRow25)
 
