@@ -381,10 +381,10 @@ Public Class clsCashFlowTemplate
                                 .Cells(1).Value = dr("Description")
                                 .Cells(0).Tag = dr("Fin_HeaderCode")
                                 .Cells(1).Tag = dr("Fin_TransactionHeaderCode")
-                                ' The second argument converts False to 0 digits after the
-                                ' decimal. For example, 1234.56 is shown as 1,235 under a
-                                ' comma-grouping culture.
-                                .Cells(2).Value = FormatNumber(dr("Amount"), False)
+                                ' With no digit count given, the regional default number of
+                                ' decimals is used. For example, 1234.56 is shown as 1,234.56
+                                ' under a comma-grouping culture.
+                                .Cells(2).Value = FormatNumber(dr("Amount"))
                             End With
                             dr = Nothing
                         Next
@@ -411,7 +411,7 @@ Public Class clsCashFlowTemplate
                                 .Cells(1).Value = dr("Description")
                                 .Cells(0).Tag = dr("Fin_COA_Code")
                                 .Cells(1).Tag = dr("Fin_COA_Code")
-                                .Cells(2).Value = FormatNumber(dr("Amount"), False)
+                                .Cells(2).Value = FormatNumber(dr("Amount"))
                             End With
                             dr = Nothing
                         Next
@@ -438,7 +438,7 @@ Public Class clsCashFlowTemplate
                                 .Cells(1).Value = dr("Description")
                                 .Cells(0).Tag = dr("Fin_COA_Code")
                                 .Cells(1).Tag = dr("Fin_COA_Code")
-                                .Cells(2).Value = FormatNumber(dr("Amount"), False)
+                                .Cells(2).Value = FormatNumber(dr("Amount"))
                             End With
                             dr = Nothing
                         Next
@@ -466,7 +466,7 @@ Public Class clsCashFlowTemplate
                                 .Cells(1).Value = dr("Description")
                                 .Cells(0).Tag = dr("Fin_CashFlow_Extra_Code")
                                 .Cells(1).Tag = dr("Fin_CashFlow_Extra_Code")
-                                .Cells(2).Value = FormatNumber(dr("Amount"), False)
+                                .Cells(2).Value = FormatNumber(dr("Amount"))
                             End With
                             dr = Nothing
                         Next
@@ -900,9 +900,9 @@ Public Class clsCashFlowTemplate
             End If
 
             ' A template must have at least one filled row in any of the four grids, or a value in
-            ' the header or the transaction description lookup. Otherwise the error is placed on
+            ' the transaction description lookup. Otherwise the error is placed on
             ' the first movement row.
-            If iNoOfInvalidData = 0 And cboCashFlowHeader.Text.Trim = "" And cboTransactionDesc.Text.Trim = "" Then
+            If iNoOfInvalidData = 0 And cboTransactionDesc.Text.Trim = "" Then
                 dgvCashFlowMovement.Rows(0).Cells(0).ErrorText = clsError.resourcesError.GetString("DefineDetails")
                 tabCashFlow.SelectTab("tabpCashFlowMovement")
                 gf_Validate = False
@@ -1551,6 +1551,7 @@ Public Class clsCashFlowTemplate
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_ValidateBatch = False
         End Try
     End Function
 
@@ -2235,7 +2236,10 @@ Public Class clsCashFlowTemplate
             End If
             iCountValidated = 0
             ' The Integer argument selects the private overload, which fills iCountValidated.
-            gf_Validate(sFinTemplateCode, iCountValidated)
+            If gf_Validate(sFinTemplateCode, iCountValidated) = False Then
+                gf_Validate = False
+                Exit Function
+            End If
             If iCountValidated > 0 Then
                 gclsError.gf_ErrorHandler("LevelThreeFour", MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error, False)
                 gf_Validate = False
