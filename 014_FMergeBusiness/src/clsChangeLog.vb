@@ -139,7 +139,7 @@ Public Class clsChangeLog
                 End If
 
             Next
-        Else
+        ElseIf FirstCell IsNot Nothing Then
             Dim row As Integer = 0
             For row = 0 To ctrlDgvData.Rows.Count - 1
                 If (ctrlDgvData.Rows(row).Cells(FirstCell).Value = StrDesc) Then
