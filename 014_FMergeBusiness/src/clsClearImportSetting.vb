@@ -127,7 +127,10 @@ Public Class clsClearImportSetting
                     .Columns.Item(4).ReadOnly = False
                 End With
             End With
+            gf_IntializeForm = True
         Catch ex As Exception
+            gf_IntializeForm = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
     Public Function gf_ClearSetting(ByRef dgvCoSelection As FMerge_DataGridViewEntry, ByRef dgvCoSelectionB As FMerge_DataGridViewEntry) As Boolean
