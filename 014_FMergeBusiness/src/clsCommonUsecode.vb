@@ -250,7 +250,7 @@ Public Class clsCommonUseCode
                          " GROUP BY B.Fin_COA_Code, COA_Code, C.Description"
             lDataSet = clsConnection.gf_ExecuteDataset(sSQLString)
             gf_WizardCopyConsoleJr_Generate_JournalDetails(lDataSet, dgResult)
-
+            Return True
         Catch ex As Exception
 
         End Try
@@ -275,8 +275,10 @@ Public Class clsCommonUseCode
                          " GROUP BY B.Fin_COA_Code, COA_Code, C.Description"
             lDataSet = clsConnection.gf_ExecuteDataset(sSQLString)
             gf_WizardCopyConsoleJr_Generate_JournalDetails(lDataSet, dgResult)
+            Return True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
@@ -304,8 +306,10 @@ Public Class clsCommonUseCode
             "Movement_BI_KeyFinancial_CopyJournalEntry_PreviousYear", _
             pCmdPara_GroupCode, pCmdPara_Period, pCmdPara_JournalCode)
             gf_WizardCopyConsoleJr_Generate_JournalDetails(lDataSet, dgResult)
+            Return True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
