@@ -37,8 +37,8 @@ Public Class clsCompanySelection
 
     ''' <summary>
     ''' Returns True only when one of the three checks below finds something. When all three find
-    ''' nothing, it shows "NoErrorFound" and returns False. An exception also returns False, without
-    ''' a message.
+    ''' nothing, it shows "NoErrorFound" and returns False. An exception is reported and also returns
+    ''' False.
     ''' </summary>
     Public Overrides Function gf_Validate() As Boolean
         Try
@@ -116,7 +116,7 @@ Public Class clsCompanySelection
             End If
 
         Catch ex As Exception
-
+            Call gclsError.gf_ErrorHandler(ex, True)
             gf_Validate = False
         End Try
 
@@ -127,9 +127,8 @@ Public Class clsCompanySelection
 #Region "Public Function/ Sub"
     ''' <summary>
     ''' A login with Fin_UserGroupCode 1 or 2 gets Show All forced on and locked, and the
-    ''' clear-import-setting button enabled. Every other login leaves sUserGroupId as "", which the
-    ''' grid overload reads. With no ORDER BY, the query does not fix which code is taken when the
-    ''' login has both.
+    ''' clear-import-setting button enabled. Every other login leaves sUserGroupId as "". With no
+    ''' ORDER BY, the query does not fix which code is taken when the login has both.
     ''' </summary>
     Public Overloads Function gf_IntializeForm(ByRef sLoginId As String, ByRef chkShowAll As CheckBox, ByRef btnClearImpSetting As Button, ByRef sUserGroupId As String) As Boolean
         Try
@@ -181,18 +180,13 @@ Public Class clsCompanySelection
                    "     A.GroupCode=B.GroupCode " & _
                    "WHERE B.LoginId='" & Replace(gLoginId, "'", "''") & "' " & _
                    "ORDER BY GroupName"
-            ' Unchecked, or checked with a non-empty sUserGroupId: only groups this login has
-            ' access to. Checked with an empty id: every group that has at least one access row.
-            ' Logins in group 1 or 2 always get the first list, because Show All is forced on for
-            ' them and sUserGroupId is set.
+            ' Unchecked: only groups this login has access to. Checked: every group that has at
+            ' least one access row; access is checked again when a group is chosen. Logins in
+            ' group 1 or 2 always get the second list, because Show All is forced on for them.
             If Not (chkShowAll.Checked) Then
                 sSQL2 = sSQL
             Else
-                If sUserGroupId <> "" Then
-                    sSQL2 = sSQL
-                Else
-                    sSQL2 = "SELECT DISTINCT GroupCode, GroupName FROM M_GroupProfile WITH (NOLOCK) WHERE GroupCode IN (SELECT DISTINCT GroupCode FROM M_UserGroup_Access WITH (NOLOCK)) ORDER BY GroupName"
-                End If
+                sSQL2 = "SELECT DISTINCT GroupCode, GroupName FROM M_GroupProfile WITH (NOLOCK) WHERE GroupCode IN (SELECT DISTINCT GroupCode FROM M_UserGroup_Access WITH (NOLOCK)) ORDER BY GroupName"
             End If
 
             dsTemp = clsConnection.gf_ExecuteDataset(sSQL2)
