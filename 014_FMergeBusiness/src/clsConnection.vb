@@ -54,10 +54,11 @@ Public Class clsConnection
             ' Exceptions go to gclsError and are not rethrown, so the caller cannot tell that the
             ' commit failed.
             objSQLTransaction.Commit()
-            objSQLConnection.Close()
-            objSQLTransaction.Dispose()
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
+        Finally
+            If Not objSQLConnection Is Nothing Then objSQLConnection.Close()
+            If Not objSQLTransaction Is Nothing Then objSQLTransaction.Dispose()
         End Try
 
     End Sub
@@ -69,10 +70,11 @@ Public Class clsConnection
         Try
             ' Exceptions here also go to gclsError and are not rethrown.
             objSQLTransaction.Rollback()
-            objSQLConnection.Close()
-            objSQLTransaction.Dispose()
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
+        Finally
+            If Not objSQLConnection Is Nothing Then objSQLConnection.Close()
+            If Not objSQLTransaction Is Nothing Then objSQLTransaction.Dispose()
         End Try
     End Sub
 
@@ -194,8 +196,11 @@ Public Class clsConnection
             ' Set before the file is read, so an empty M_FinmergeServer table returns True with
             ' strConnection unchanged. A missing file or table ends in the Catch with False.
             gf_LoadLocalConnection = True
-            dtsTmp.ReadXml(o_FileStream)
-            o_FileStream.Close()
+            Try
+                dtsTmp.ReadXml(o_FileStream)
+            Finally
+                o_FileStream.Close()
+            End Try
             'Fill Server Information
             dtbTmp = dtsTmp.Tables(dtsTmp.Tables.IndexOf("M_FinmergeServer"))
             If dtbTmp.Rows.Count > 0 Then
@@ -467,8 +472,11 @@ Errorhandler:
             Dim o_FileStream As New System.IO.FileStream(strFileName, IO.FileMode.Open)
 
             gf_LoadNetwordConnection = True
-            dtsTmp.ReadXml(o_FileStream)
-            o_FileStream.Close()
+            Try
+                dtsTmp.ReadXml(o_FileStream)
+            Finally
+                o_FileStream.Close()
+            End Try
             'Fill Server Information
             dtbTmp = dtsTmp.Tables(dtsTmp.Tables.IndexOf("M_FinmergeServer"))
 
@@ -499,8 +507,11 @@ Errorhandler:
             End If
             Dim o_FileStream As New System.IO.FileStream(strFileName, IO.FileMode.Open)
             gf_LoadNetworkConnectionbutton = True
-            dtsTmp.ReadXml(o_FileStream)
-            o_FileStream.Close()
+            Try
+                dtsTmp.ReadXml(o_FileStream)
+            Finally
+                o_FileStream.Close()
+            End Try
             'Fill Server Information
             dtbTmp = dtsTmp.Tables(dtsTmp.Tables.IndexOf("M_FinmergeServer"))
             ' An empty table returns True and leaves strConnection as it was.
