@@ -166,6 +166,8 @@ Public Class clsCurrencyDefault
                 End If
             End With
 
+            gf_SaveRecord = True
+
         Catch ex As Exception
             Call gclsError.gf_ErrorHandler(ex, True)
         End Try
