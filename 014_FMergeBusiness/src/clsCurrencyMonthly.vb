@@ -43,7 +43,7 @@ Public Class clsCurrencyMonthly
                 ' @Fin_CurrencyCode value on save.
                 .Columns(0).Name = "Fin_CurrencyCode" : .Columns(0).HeaderText = "Fin_CurrencyCode" : .Columns(0).Visible = False
                 .Columns.Insert(1, New DrateTix.FMerge_DataGridViewEntry.FMerge_TextBox)
-                .Columns(1).Name = "CurrencyCode" : .Columns(1).HeaderText = "Currency Code" : .Columns(1).Width = Len(.Columns(1).HeaderText) : .Columns(1).ReadOnly = True
+                .Columns(1).Name = "CurrencyCode" : .Columns(1).HeaderText = "Currency Code" : .Columns(1).Width = Len(.Columns(1).HeaderText) * 13 : .Columns(1).ReadOnly = True
                 .Columns.Insert(2, New DrateTix.FMerge_DataGridViewEntry.FMerge_TextBox)
                 ' Widths scale with header length, e.g. "Description" is 11 characters × 32 = 352.
                 .Columns(2).Name = "Description" : .Columns(2).HeaderText = "Description" : .Columns(2).Width = Len(.Columns(2).HeaderText) * 32 : .Columns(2).ReadOnly = True
