@@ -320,8 +320,11 @@ Public Class clsDRAVEVIOForeignExchangeReserve
             'Round up the Value for Debit Credit
             numDebit.Text = FormatNumber(numDebit.Text, False)
             numCredit.Text = FormatNumber(numCredit.Text, False)
+            Return True
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
@@ -514,6 +517,7 @@ Public Class clsDRAVEVIOForeignExchangeReserve
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
@@ -728,6 +732,7 @@ Public Class clsDRAVEVIOForeignExchangeReserve
                     End If
                 Next
             End If
+            Return True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -1128,7 +1133,8 @@ Public Class clsDRAVEVIOForeignExchangeReserve
 
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
@@ -1264,7 +1270,8 @@ Public Class clsDRAVEVIOForeignExchangeReserve
 
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 End Class
