@@ -214,7 +214,7 @@ Partial Public Class clsEntity
                 ' group; their rules follow the entity name apart from the bracket and comma
                 ' checks.
                 If IsGroup.Checked = True Then
-                    If txtGroupName.Text = "" Then
+                    If txtGroupName.Text.Trim = "" Then
                         TabDetails.SelectTab("TabpEntity")
                         ErrorProvider.SetError(txtGroupName, clsError.resourcesError.GetString("GroupNameBlank"))
                         txtGroupName.Focus()
@@ -250,7 +250,7 @@ Partial Public Class clsEntity
 
                     End If
 
-                    If txtGroupShortName.Text = "" Then
+                    If txtGroupShortName.Text.Trim = "" Then
                         TabDetails.SelectTab("TabpEntity")
                         ErrorProvider.SetError(txtGroupShortName, clsError.resourcesError.GetString("DefineData"))
                         txtGroupShortName.Focus()
@@ -332,30 +332,30 @@ Partial Public Class clsEntity
 
                     ' Only a new entity, with no main code yet, must carry positive acquired
                     ' shares, associate cost, exchange rate and total investment cost; an edit
-                    ' skips these four checks. They compare the raw Text with 0, so the text is
-                    ' converted to a number at run time.
+                    ' skips these four checks. Empty text counts as 0, so a blank field is
+                    ' refused.
                     If sFinEntityMainCode = "" Then
-                        If txtNoOfShare.Text <= 0 Then
+                        If clsExtended.IsDBNumberNull(txtNoOfShare.Text) <= 0 Then
                             TabDetails.SelectTab("TabpEntity")
                             ErrorProvider.SetError(txtNoOfShare, clsError.resourcesError.GetString("InvalidNoOfShare"))
                             Return False
                         End If
 
-                        If txtAssociateCost.Text.Trim <= 0 Then
+                        If clsExtended.IsDBNumberNull(txtAssociateCost.Text.Trim) <= 0 Then
                             TabDetails.SelectTab("TabpEntity")
                             ErrorProvider.SetError(txtAssociateCost, clsError.resourcesError.GetString("InvalidtxtEntityAssociateCost"))
                             txtAssociateCost.Focus()
                             Return False
                         End If
 
-                        If txtExchangeRate.Text.Trim <= 0 Then
+                        If clsExtended.IsDBNumberNull(txtExchangeRate.Text.Trim) <= 0 Then
                             TabDetails.SelectTab("TabpEntity")
                             ErrorProvider.SetError(txtExchangeRate, clsError.resourcesError.GetString("InvalidCostExchangeRate"))
                             txtExchangeRate.Focus()
                             Return False
                         End If
 
-                        If txtTotalInvestmentCost.Text.Trim <= 0 Then
+                        If clsExtended.IsDBNumberNull(txtTotalInvestmentCost.Text.Trim) <= 0 Then
                             TabDetails.SelectTab("TabpEntity")
                             ErrorProvider.SetError(txtTotalInvestmentCost, clsError.resourcesError.GetString("InvalidTotalInvestmentCost"))
                             txtTotalInvestmentCost.Focus()
@@ -508,6 +508,7 @@ Partial Public Class clsEntity
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            Return False
         End Try
 
     End Function
