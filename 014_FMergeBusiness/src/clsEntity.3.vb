@@ -71,7 +71,8 @@ Partial Public Class clsEntity
             End With
 
         Catch ex As Exception
-            ' Any exception counts as a failed check, and no message is shown.
+            ' Any exception is reported through the error handler and counts as a failed check.
+            gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
 
@@ -133,6 +134,7 @@ Partial Public Class clsEntity
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
 
@@ -525,6 +527,8 @@ Partial Public Class clsEntity
                     gclsError.gf_ErrorHandler("ChangeTranxDateNoImpactShareIssueShareHist", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
                 End If
             End If
+
+            gf_SaveRecord = True
 
         Catch ex As Exception
             ' Errors are reported through the error handler, and the method returns False. Steps
