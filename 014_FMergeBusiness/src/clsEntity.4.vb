@@ -225,8 +225,9 @@ Partial Public Class clsEntity
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            sExistingCode = .Rows(0).Item("EntityFrontCode")
-                            sExistingDesc = .Rows(0).Item("Description")
+                            sExistingCode = clsExtended.IsDBStrNull(.Rows(0).Item("EntityFrontCode"))
+                            sExistingDesc = clsExtended.IsDBStrNull(.Rows(0).Item("Description"))
+                            gf_RetrieveExistingDesc = True
                         End If
                     End With
                 End If
@@ -234,7 +235,8 @@ Partial Public Class clsEntity
 
         Catch ex As Exception
             'Problem could not retrieve record
-
+            gf_RetrieveExistingDesc = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
@@ -253,6 +255,7 @@ Partial Public Class clsEntity
                 With pclsTrxEntityImmediateHoliding
                     .gf_IntializeForm(cmbImmediateHolding, sFinEntityMainCode)
                     If Not .gf_ValidateDate(ErrorProvider, cmbImmediateHolding, sFinEntityMainCode, dtpstart) Then
+                        cmbImmediateHolding.Dispose()
                         Validation = False
                         Exit Function
                     End If
@@ -269,11 +272,11 @@ Partial Public Class clsEntity
                 With dsTemp
                     If .Tables.Count > 0 Then
                         With .Tables(0)
-                            If .Rows.Count > 0 Then LastEndortrxdate = Format(.Rows(0).Item("TrxDate"), "dd MMM yyyy")
+                            If .Rows.Count > 0 AndAlso Not IsDBNull(.Rows(0).Item("TrxDate")) Then LastEndortrxdate = Format(.Rows(0).Item("TrxDate"), "dd MMM yyyy")
                         End With
                     End If
                 End With
-                If CDate(LastEndortrxdate) > CDate(Format(dtpstart.Value, "dd MMM yyyy")) Then
+                If LastEndortrxdate <> "" AndAlso CDate(LastEndortrxdate) > CDate(Format(dtpstart.Value, "dd MMM yyyy")) Then
                     ErrorProvider.SetError(dtpstart, "The date entered shall not be earlier than '" & LastEndortrxdate & "'")
                     Validation = False
                     Exit Function
@@ -374,6 +377,7 @@ Partial Public Class clsEntity
         Catch ex As Exception
             gf_CheckEntityUsed = False
             gf_RollbackTrans()
+            gclsError.gf_ErrorHandler(ex, True)
 
         End Try
 
