@@ -14,8 +14,8 @@ Partial Public Class clsEntity
         Dim dsCountry As DataSet
         Dim strSQLQuery As String
 
-        ' Any failure leaves the grid in whatever state it reached, and nothing is reported to the
-        ' user.
+        ' Any failure leaves the grid in whatever state it reached, and the error is reported to
+        ' the user.
         Try
             dsCountry = New DataSet
             strSQLQuery = ""
@@ -109,6 +109,7 @@ Partial Public Class clsEntity
             dgv.Columns("Description").ReadOnly = True
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         Finally
 
         End Try
@@ -144,7 +145,7 @@ Partial Public Class clsEntity
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            cboGroup.ReturnID(.Rows(0).Item("Fin_Entity_Main_Code"), "Fin_Entity_Main_Code")
+                            cboGroup.Text = cboGroup.ReturnID(.Rows(0).Item("Fin_Entity_Main_Code"), "Fin_Entity_Main_Code")
                         End If
                     End With
                 End If
@@ -311,6 +312,7 @@ Partial Public Class clsEntity
                 .ReturnValue = "Description"
             End With
             dgvSummary.RowHeadersVisible = False
+            gf_IntializeForm = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         Finally
@@ -363,7 +365,7 @@ Partial Public Class clsEntity
 
 
             '============== check if batch name is already exist in database then delete the old record with same batch
-            If gf_RetrieveDeleteRecordImportTB(strBatchName, sFormName) = 1 Then
+            If gf_RetrieveDeleteRecordImportTB(strBatchName, sFormName, True) = 1 Then
 
                 If Not clsExtended.gf_AuditTrialInsert(sFormName, "", "", "", "", _
                             strBatchName, "", "", "", "", "", "", "", "", "Delete", True, "") Then
@@ -455,7 +457,7 @@ Partial Public Class clsEntity
     End Function
 
     '============== to check if batch is already exist then it already record 
-    Public Function gf_RetrieveDeleteRecordImportTB(ByRef sBatchName As String, ByRef sFormName As String) As Integer
+    Public Function gf_RetrieveDeleteRecordImportTB(ByRef sBatchName As String, ByRef sFormName As String, Optional ByVal blnPassError As Boolean = False) As Integer
         ' 0 = record not exist 
         ' 1 = recored exist with same batch name, need to delete
         Dim dsBatchDelete As DataSet
@@ -509,9 +511,12 @@ Partial Public Class clsEntity
             End If
 
         Catch ex As Exception
-            ' A failed check returns 0, so gf_SaveRecord skips the Delete audit entry, but it
-            ' still runs the delete procedure for the batch.
+            ' A failed check is passed on to gf_SaveRecord, which rolls back and reports it
+            ' instead of running the delete procedure for the batch; other callers get 0 and
+            ' the error is reported here.
             gf_RetrieveDeleteRecordImportTB = 0
+            If blnPassError Then Throw
+            gclsError.gf_ErrorHandler(ex, True)
 
         Finally
 
