@@ -243,6 +243,7 @@ Partial Public Class clsEntity
 
         Catch ex
             gclsError.gf_ErrorHandler(ex, False)
+            Return False
         End Try
 
     End Function
