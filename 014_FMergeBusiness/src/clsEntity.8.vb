@@ -99,8 +99,8 @@ Partial Public Class clsEntity
             sSQLstmt = ""
             sWhereClause = ""
 
-            ' CLng throws on a non-numeric entity code. The empty Catch then leaves the arrays as
-            ' passed in.
+            ' CLng throws on a non-numeric entity code. The Catch then returns False and leaves the
+            ' arrays as passed in.
             sWhereClause = "GroupCode = " & gCompanyCode & " AND EntityCode = " & CLng(sFinEntityCode)
 
             'get data for Business Segment
@@ -176,8 +176,10 @@ Partial Public Class clsEntity
                 End If
             End With
 
-        Catch ex As Exception
+            gf_SegmentDataIntializeForm = True
 
+        Catch ex As Exception
+            gf_SegmentDataIntializeForm = False
         End Try
 
     End Function
@@ -297,6 +299,7 @@ Partial Public Class clsEntity
                 End If
             End If
 
+            gf_RetrieveEntityBackEndCode = True
 
         Catch ex As Exception
             ' On error, the failure is reported and False is returned.
