@@ -80,7 +80,7 @@ Partial Public Class clsEntity
             "INNER JOIN M_EntityType D WITH (NOLOCK) ON D.EntityTypeCode = B.EntityTypeCode " & _
             "WHERE A.Group_Code = '" & gCompanyCode & "' AND       " & _
             "B.TrxDate=(SELECT Max(TrxDate) FROM Trx_Entity_History WITH (NOLOCK)                  WHERE Trx_Entity_History.Fin_Entity_Main_Code= A.Fin_Entity_Main_Code) AND       " & _
-            "B.EntityHistoryCode= (SELECT EntityHistoryCode FROM Trx_Entity_History WITH (NOLOCK)                             WHERE Trx_Entity_History.Fin_Entity_Main_Code= A.Fin_Entity_Main_Code AND EndDate IS NULL) " & _
+            "B.EntityHistoryCode= (SELECT MAX(EntityHistoryCode) FROM Trx_Entity_History WITH (NOLOCK)                             WHERE Trx_Entity_History.Fin_Entity_Main_Code= A.Fin_Entity_Main_Code AND EndDate IS NULL) " & _
             "ORDER BY A.EntityFrontCode"
 
             sqlDs = gf_ExecuteDataset(sSql)
@@ -242,7 +242,7 @@ Partial Public Class clsEntity
                 .ReadOnly = False
                 .Columns("Fin_IndustriesCode").Visible = False
                 .Columns("Description").ReadOnly = True
-                .Columns("Description").HeaderText = "Country"
+                .Columns("Description").HeaderText = "Industry"
             End With
 
             ' Each combo must already hold at least one item, or setting SelectedIndex throws and
@@ -499,6 +499,7 @@ Partial Public Class clsEntity
             ' The commit runs only after the procedure returns without throwing.
             gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sSqlStoredProc, sqlAddParam2, sqlAddParam1)
             gf_CommitTrans()
+            Return True
 
 
         Catch ex As Exception
