@@ -49,7 +49,7 @@ Partial Public Class clsExport
             clsConnection.gf_ExecuteDataset(sSql)
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, False)
         End Try
 
     End Sub
