@@ -47,6 +47,7 @@ Partial Public Class clsExport
                     Name = CStr(.Rows(0).Item("Description"))
                 End If
             End With
+            gf_IntializeForm = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
