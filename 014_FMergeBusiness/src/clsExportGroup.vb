@@ -208,7 +208,7 @@ Public Class clsExportGroup
                     If .Tables.Count > 0 Then
                         ' Relies on gf_ProcessReport having named its first table "TB".
                         With .Tables(.Tables.IndexOf("TB"))
-                            If .Rows.Count > 0 Then
+                            If .Rows.Count > 0 AndAlso sFinCodeForPL <> "" Then
                                 Dim ArRwPL() As DataRow
                                 ' This check runs before the segment, OCI and YTD procedures, so a
                                 ' refused export never runs them. The progress bar and status are
@@ -307,17 +307,20 @@ Public Class clsExportGroup
                     Return False
                 End If
                 Call gclsError.gf_ErrorHandler("ExportSuccess", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
+                Return True
 
             End If
         Catch ex As Exception
-
+            ProgressBar.Value = 0
+            lblStatus.Text = ""
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
 
     ''' <summary>
-    ''' Runs Movement_Export_Group at level 4 and names the first result table "TB". It returns
-    ''' Nothing on any error.
+    ''' Runs Movement_Export_Group at level 4 and names the first result table "TB". Any error is
+    ''' passed on to the caller.
     ''' </summary>
     Private Function gf_ProcessReport(ByRef cboFromPeriod As FMerge_LookUp, _
                                     ByRef cboToPeriod As FMerge_LookUp, _
@@ -342,7 +345,7 @@ Public Class clsExportGroup
             ds.Tables(0).TableName = "TB"
             Return ds
         Catch ex As Exception
-            Return Nothing
+            Throw
         End Try
     End Function
 
@@ -372,7 +375,7 @@ Public Class clsExportGroup
             ds.Tables(0).TableName = "TBSegment"
             Return ds
         Catch ex As Exception
-            Return Nothing
+            Throw
         End Try
     End Function
     Private Function gf_ProcessReportOCI(ByRef cboFromPeriod As FMerge_LookUp, _
@@ -395,7 +398,7 @@ Public Class clsExportGroup
             ds.Tables(0).TableName = "TBOCI"
             Return ds
         Catch ex As Exception
-            Return Nothing
+            Throw
         End Try
     End Function
     ''' <summary>
@@ -421,7 +424,7 @@ Public Class clsExportGroup
             ds.Tables(0).TableName = "TBSegmentYTD"
             Return ds
         Catch ex As Exception
-            Return Nothing
+            Throw
         End Try
     End Function
     ''' <summary>
