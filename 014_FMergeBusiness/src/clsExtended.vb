@@ -67,8 +67,8 @@ Public Class clsExtended
     ''' ************************************************************************************************
     Public Shared Function IsDBNumberNothing(ByVal sValue As Object) As Object
         Try
-            Select Case sValue
-                Case Is = IsDBNull(sValue)
+            Select Case True
+                Case Is = (IsDBNull(sValue) OrElse sValue Is Nothing)
                     Return Nothing
                 Case Else
                     Return CInt(sValue)
@@ -125,7 +125,7 @@ Public Class clsExtended
     ''' ************************************************************************************************
     Public Shared Function FormatDate(ByRef objCtrl As Date)
         Try
-            objCtrl = CDate(objCtrl.ToString("MM/dd/yyyy"))
+            objCtrl = objCtrl.Date
         Catch ex As Exception
             Return Nothing
         End Try
@@ -1377,18 +1377,40 @@ Public Class clsExtended
                                 End If
                             End With
                         Else
-                            txtRate.Text = gf_RetrieveCurrency(IsDBStrNull(sCode))
+                            txtRate.Text = gf_RetrieveRefEntityRate(IsDBStrNull(sCode))
                             clsExtend.gf_NumBoxFormatNumber(txtRate, txtRate.DecimalPoint)
                         End If
                     End With
                 Else
-                    txtRate.Text = gf_RetrieveCurrency(IsDBStrNull(sCode))
+                    txtRate.Text = gf_RetrieveRefEntityRate(IsDBStrNull(sCode))
                     clsExtend.gf_NumBoxFormatNumber(txtRate, txtRate.DecimalPoint)
                 End If
             End With
         Catch ex As Exception
             Return False
         End Try
+    End Function
+
+    '**************************************************************************************************
+    '* Usage: To Retrieve the currency rate of a reference entity
+    '* Params: Reference Entity Code
+    '* Returns: Double
+    '**************************************************************************************************
+    Private Shared Function gf_RetrieveRefEntityRate(ByVal sCode As String) As Double
+        Dim pDataSet As DataSet
+        Dim sSQL As String
+        sSQL = "SELECT B.Rate " _
+                & "FROM M_EntityReference A WITH (NOLOCK) " _
+                & "INNER JOIN M_Currency B WITH (NOLOCK) " _
+                & "ON      A.Fin_CurrencyCode = B.Fin_CurrencyCode " _
+                & "WHERE A.GroupCode=@GroupCode " _
+                & "AND       B.GroupCode=@GroupCode " _
+                & "AND A.Fin_EntityReference_Code=@Code"
+        pDataSet = gf_ExecuteStoredProcedureDataSet(CommandType.Text, sSQL, New SqlParameter("@GroupCode", gCompanyCode), New SqlParameter("@Code", sCode))
+        If pDataSet.Tables(0).Rows.Count > 0 Then
+            Return IsDBNumberNull(pDataSet.Tables(0).Rows(0).Item("Rate"))
+        End If
+        Return 0
     End Function
 
     ''' ************************************************************************************************
@@ -1554,10 +1576,11 @@ Public Class clsExtended
 
         Try
             If bValidation = True Then
-                lAccessCmd.CommandText = "SELECT DISTINCT COUNT([Code]) FROM [" & ExcelSheetName & "] WHERE IsNull([Code])=False " _
+                lAccessCmd.CommandText = "SELECT [Code] FROM [" & ExcelSheetName & "] WHERE IsNull([Code])=False " _
                                              & "AND IsNull([Description])=False " _
                                              & "AND IsEmpty([Code])=False " _
-                                             & "AND IsEmpty([Description])=False"
+                                             & "AND IsEmpty([Description])=False " _
+                                             & "GROUP BY [Code] HAVING COUNT(*) > 1"
 
                 da.SelectCommand = lAccessCmd
                 da.SelectCommand.Connection = lAccessConn
@@ -1565,9 +1588,10 @@ Public Class clsExtended
                 da.Fill(dsMain, "ImportTable")
                 lAccessConn.Close()
 
-                If dsMain.Tables(0).Rows.Count > 1 Then
+                If dsMain.Tables(0).Rows.Count > 0 Then
                     gclsError.gf_ErrorHandler("DuplicateImportCOACode", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
                     sErrorMsg = clsError.resourcesError.GetString("DuplicateImportCOACode")
+                    bSuccessful = False
                     Return bSuccessful
                 End If
             End If
@@ -1741,6 +1765,10 @@ Public Class clsExtended
             sDir = sADDomain
             sDomainAndUsername = sDir & "\" & sLoginName
             sPwd = sPassword
+            If String.IsNullOrEmpty(sPwd) Then
+                gf_ValidateActiveDirectory = False
+                Exit Function
+            End If
             sDomain = sDir.Split(New Char() {"."c})
             For Each sDomainPart As String In sDomain
                 If sDomain(sDomain.Length - 1).Equals(sDomainPart) Then
