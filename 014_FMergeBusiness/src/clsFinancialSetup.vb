@@ -435,6 +435,7 @@ Public Class clsFinancialSetup
                     Next
                 End If
             End If
+            gf_SaveRecord = True
 
         Catch ex As Exception
             ' Any failure while saving is rolled back through clsConnection before the error
