@@ -84,6 +84,7 @@ Public Class clsFullText
             Catch ex As Exception
 
             End Try
+            gf_SaveRecord = True
         Catch ex As Exception
 
         End Try
