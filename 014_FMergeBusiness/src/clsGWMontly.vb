@@ -179,6 +179,7 @@ Public Class clsGWMontly
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -225,6 +226,7 @@ Public Class clsGWMontly
                 ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, lds, gv_strTitle, strSourceTableName, gv_strReportFileName, cboEntity.Text, ""))
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
