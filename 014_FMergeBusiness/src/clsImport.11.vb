@@ -258,7 +258,7 @@ Partial Public Class clsImport
                         paraEntityCode.Value = pf_EntityCodeTrans(IsDBNumberNull(.Rows(intCntr).Item("Entity_Code")))
                         ' This value is passed unconverted. A DBNull here is sent as SQL NULL.
                         paraFinScheduleCode.Value = .Rows(intCntr).Item("Fin_ScheduleCode")
-                        paraFinJournalCode.Value = pf_EntityCodeTrans(IsDBNumberNull(.Rows(intCntr).Item("Fin_JournalCode")))
+                        paraFinJournalCode.Value = pf_JournalCode(IsDBStrNull(.Rows(intCntr).Item("Fin_JournalCode")))
                         paraShareholdingPercent.Value = IsDBNumberNull(.Rows(intCntr).Item("ShareholdingPercent"))
                         paraAdditionalShareholdingPercent.Value = IsDBNumberNull(.Rows(intCntr).Item("AdditionalShareholdingPercent"))
                         paraCost.Value = IsDBNumberNull(.Rows(intCntr).Item("Cost"))
