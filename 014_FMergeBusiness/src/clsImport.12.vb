@@ -172,7 +172,7 @@ Partial Public Class clsImport
                     prmFinOtherGoodwillOCISubCode.Value = pf_OCISubCategoryCode(IsDBStrNull(row(idx)("Fin_OtherGoodwill_OCI_Sub_Code")))
                     prmFinOtherGoodwillOCIDescCode.Value = pf_OCIDescriptionCode(IsDBStrNull(row(idx)("Fin_OtherGoodwill_OCI_Desc_Code")))
 
-                    prmOtherGoodwillOCITax.Value = IsDBNumberNull(row(idx)("ReserveOCITax"))
+                    prmOtherGoodwillOCITax.Value = IsDBNumberNull(row(idx)("OtherGoodwillOCITax"))
                     prmOCINCIShareholdingPercent.Value = IsDBNumberNull(row(idx)("OCINCIShareholdingPercent"))
                     ' The manual input flag is passed as stored, without null handling, like the
                     ' flags in gf_GoodwillExtra.
