@@ -562,7 +562,7 @@ Partial Public Class clsImport
     ''' Maps a saved budget plan code to a plan code for the current company. If the saved plan row
     ''' has Fin_New_BudgetPlan_Code, that value is used. Otherwise M_BudgetPlan is searched by Code,
     ''' Description and BudgetType. The result is 0 for an empty code, no saved row, or no match.
-    ''' After an exception it is also 0, because the Integer return value is never set.
+    ''' An exception is passed on to the caller.
     ''' </summary>
     Private Function pf_BudgetPlanCode(ByRef sFinBudgetPlanCode As String) As Integer
         Dim ls_Sql As String
@@ -619,7 +619,7 @@ Partial Public Class clsImport
             End If
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, True)
+            Throw
         End Try
     End Function
 
