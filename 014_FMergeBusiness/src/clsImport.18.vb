@@ -252,7 +252,7 @@ Partial Public Class clsImport
                     ' returned is used.
                     lSQL = "SELECT Fin_AuditAdjustmentCode FROM Trx_AuditAdjustment_Main WITH (NOLOCK) WHERE JournalType= '" & ldrSelectRows(0).Item("JournalType").ToString().Replace("'", "''") & "' AND JournalNo= '" & ldrSelectRows(0).Item("JournalNo").ToString().Replace("'", "''") & "' AND " & _
                             "      CONVERT(DATETIME, CONVERT(CHAR(25), JournalDate, 106)) = " & _
-                            "      CONVERT(DATETIME, CONVERT(CHAR(25), '" & Format(ldrSelectRows(0).Item("JournalDate"), "dd MMM yyyy") & "', 106)) AND " & _
+                            "      CONVERT(DATETIME, CONVERT(CHAR(25), '" & CDate(ldrSelectRows(0).Item("JournalDate")).ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "', 106)) AND " & _
                             "      GroupCode='" & gCompanyCode & "'"
                     ldsTmp = clsConnection.gf_ExecuteDataset(lSQL)
                 End If
@@ -381,6 +381,8 @@ Partial Public Class clsImport
             End With
 
         Catch ex As Exception
+            gf_AuditAdjTemplate = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
