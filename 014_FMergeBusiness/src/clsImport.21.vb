@@ -104,7 +104,7 @@ Partial Public Class clsImport
                 End If
             End With
         Catch ex As Exception
-            gf_OtherCategoryImport = True
+            gf_OtherCategoryImport = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
@@ -243,7 +243,7 @@ Partial Public Class clsImport
             End With
 
         Catch ex As Exception
-            gf_NotesdefaultPassword = True
+            gf_NotesdefaultPassword = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
 
