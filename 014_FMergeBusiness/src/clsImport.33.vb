@@ -69,29 +69,29 @@ Partial Public Class clsImport
             strSQLString = "CREATE TABLE M_AdvInterco_StockExclude_Main_Restore(Fin_AdvInterco_StockExclude_Code Fin_Code_Int NULL, GroupCode Fin_Code_Int NULL, Code Fin_Code_NvarChar NULL, Description Fin_Description NULL, LoginID Fin_Code_Int NULL)"
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("M_AdvInterco_StockExclude_Main_Restore", dtMAdvIntercoStockExcludeMain) = False Then pf_AdvIntercoStockExclSetup = False : Exit Try
+            If gf_BulkCopy("M_AdvInterco_StockExclude_Main_Restore", dtMAdvIntercoStockExcludeMain) = False Then pf_AdvIntercoStockExclSetup = False : GoTo DropRestoreTables
 
             strSQLString = "CREATE TABLE M_AdvInterco_StockExclude_Detail_Restore(Fin_AdvInterco_StockExclude_Code Fin_Code_Int NULL, EntityCodeI Fin_Code_Int NULL, EntityCodeII Fin_Code_Int NULL, Entity1IsReference bit NULL, Entity2IsReference bit NULL, Fin_Adv_StockCode Fin_Code_Int NULL, ExcludeAllCode bit NULL)"
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("M_AdvInterco_StockExclude_Detail_Restore", dtMAdvIntercoStockExcludeDetail) = False Then pf_AdvIntercoStockExclSetup = False : Exit Try
+            If gf_BulkCopy("M_AdvInterco_StockExclude_Detail_Restore", dtMAdvIntercoStockExcludeDetail) = False Then pf_AdvIntercoStockExclSetup = False : GoTo DropRestoreTables
 
             ' The statement built into strSQLString must create M_Entity_Main_Restore, since the
             ' next bulk copy targets that name.
             gf_CreateCommonTblStr("M_Entity_Main", strSQLString)
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("M_Entity_Main_Restore", dtEntity) = False Then pf_AdvIntercoStockExclSetup = False : Exit Try
+            If gf_BulkCopy("M_Entity_Main_Restore", dtEntity) = False Then pf_AdvIntercoStockExclSetup = False : GoTo DropRestoreTables
 
             gf_CreateCommonTblStr("M_AdvInterCo_Stock_Main", strSQLString)
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("M_AdvInterCo_Stock_Main_Restore", dtMAdvInterCoStockMain) = False Then pf_AdvIntercoStockExclSetup = False : Exit Try
+            If gf_BulkCopy("M_AdvInterCo_Stock_Main_Restore", dtMAdvInterCoStockMain) = False Then pf_AdvIntercoStockExclSetup = False : GoTo DropRestoreTables
 
             gf_CreateCommonTblStr("M_EntityReference", strSQLString)
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("M_EntityReference_Restore", dtMEntityReference) = False Then pf_AdvIntercoStockExclSetup = False : Exit Try
+            If gf_BulkCopy("M_EntityReference_Restore", dtMEntityReference) = False Then pf_AdvIntercoStockExclSetup = False : GoTo DropRestoreTables
 
             ' The procedure receives only group and login. The rows it inserts come from the
             ' _Restore tables staged above.
@@ -119,6 +119,7 @@ Partial Public Class clsImport
                 End If
             End With
 
+DropRestoreTables:
             strSQLString = strCheckExist
             dtChk = gf_ExecuteDataset(strSQLString)
             gf_DropData(dtChk)
@@ -165,27 +166,27 @@ Partial Public Class clsImport
             strSQLString = "CREATE TABLE Trx_CashFlow_SubGroupInfo_Main_Restore(Fin_CF_SubGroup_Info_Code Fin_Code_Int NULL, GroupCode Fin_Code_Int NULL, EntityCode Fin_Code_Int NULL, TransactionType Fin_Code_Int NULL, Fin_Period_Code Fin_Code_Int NULL, VarCOACode Fin_Code_Int NULL, VarAmt Fin_Value NULL, LoginID Fin_Code_Int NULL)"
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("Trx_CashFlow_SubGroupInfo_Main_Restore", dtTrxCashFlowSubGroupInfoMain) = False Then gf_CashFlowSubGroupInfoImport = False : Exit Try
+            If gf_BulkCopy("Trx_CashFlow_SubGroupInfo_Main_Restore", dtTrxCashFlowSubGroupInfoMain) = False Then gf_CashFlowSubGroupInfoImport = False : GoTo DropRestoreTables
 
             strSQLString = "CREATE TABLE Trx_CashFlow_SubgroupInfo_Detail_Restore(Fin_CF_SubGroup_Info_Code Fin_Code_Int NULL, Fin_CF_SubGroup_Info_Detail_Code Fin_Code_Int NULL, Fin_COA_Code Fin_Code_Int NULL, TBAmount Fin_Value NULL, Rate Fin_Currency NULL, ManualRate bit NULL, LocalValue Fin_Value NULL, Description Fin_Description NULL)"
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("Trx_CashFlow_SubgroupInfo_Detail_Restore", dtTrxCashFlowSubgroupInfoDetail) = False Then gf_CashFlowSubGroupInfoImport = False : Exit Try
+            If gf_BulkCopy("Trx_CashFlow_SubgroupInfo_Detail_Restore", dtTrxCashFlowSubgroupInfoDetail) = False Then gf_CashFlowSubGroupInfoImport = False : GoTo DropRestoreTables
 
             gf_CreateCommonTblStr("M_Period", strSQLString)
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("M_Period_Restore", dtPeriod) = False Then gf_CashFlowSubGroupInfoImport = False : Exit Try
+            If gf_BulkCopy("M_Period_Restore", dtPeriod) = False Then gf_CashFlowSubGroupInfoImport = False : GoTo DropRestoreTables
 
             gf_CreateCommonTblStr("M_Entity_Main", strSQLString)
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("M_Entity_Main_Restore", dtEntity) = False Then gf_CashFlowSubGroupInfoImport = False : Exit Try
+            If gf_BulkCopy("M_Entity_Main_Restore", dtEntity) = False Then gf_CashFlowSubGroupInfoImport = False : GoTo DropRestoreTables
 
             gf_CreateCommonTblStr("M_COA_LevelFour", strSQLString)
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("M_COA_LevelFour_Restore", dtCOALevelFour) = False Then gf_CashFlowSubGroupInfoImport = False : Exit Try
+            If gf_BulkCopy("M_COA_LevelFour_Restore", dtCOALevelFour) = False Then gf_CashFlowSubGroupInfoImport = False : GoTo DropRestoreTables
 
             Dim sqlGroupCode As New SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
             Dim sqlLoginid As New SqlClient.SqlParameter("@LoginID", SqlDbType.Int)
@@ -209,6 +210,7 @@ Partial Public Class clsImport
                 End If
             End With
 
+DropRestoreTables:
             strSQLString = strCheckExist
             dtChk = gf_ExecuteDataset(strSQLString)
             gf_DropData(dtChk)
@@ -341,37 +343,37 @@ Partial Public Class clsImport
             strSQLString = "CREATE TABLE Trx_CashFlow_SubGroup_Forex_Main_Restore(Fin_CashFlow_SubGroup_Forex_Code Fin_Code_Int NULL, GroupCode Fin_Code_Int NULL, EntityCode Fin_Code_Int NULL, Fin_Period_Code Fin_Code_Int NULL, LoginID Fin_Code_Int NULL)"
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("Trx_CashFlow_SubGroup_Forex_Main_Restore", dtTrxCashFlowSubGroupForexMain) = False Then gf_CashFlowSubGroupForexImport = False : Exit Try
+            If gf_BulkCopy("Trx_CashFlow_SubGroup_Forex_Main_Restore", dtTrxCashFlowSubGroupForexMain) = False Then gf_CashFlowSubGroupForexImport = False : GoTo DropRestoreTables
 
             strSQLString = "CREATE TABLE Trx_CashFlow_SubGroup_Forex_Detail_Restore(Fin_CashFlow_SubGroup_Forex_Code Fin_Code_Int NULL, Fin_SubCategoryCode Fin_Code_Int NULL, Amount Fin_Value NULL, ExchangeRate Fin_Currency NULL, LocalAmount Fin_Value NULL)"
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("Trx_CashFlow_SubGroup_Forex_Detail_Restore", dtTrxCashFlowSubGroupForexDetail) = False Then gf_CashFlowSubGroupForexImport = False : Exit Try
+            If gf_BulkCopy("Trx_CashFlow_SubGroup_Forex_Detail_Restore", dtTrxCashFlowSubGroupForexDetail) = False Then gf_CashFlowSubGroupForexImport = False : GoTo DropRestoreTables
 
             strSQLString = "CREATE TABLE Trx_CashFlow_SubGroup_Forex_MIAcqDispEX_Restore(Fin_CashFlow_SubGroup_Forex_Code Fin_Code_Int NULL, Fin_CashFlow_Extra_Code Fin_Code_Int NULL, Amount Fin_Value NULL, ExchangeRate Fin_Currency NULL, LocalAmount Fin_Value NULL)"
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("Trx_CashFlow_SubGroup_Forex_MIAcqDispEX_Restore", dtTrxCashFlowSubGroupForexMIAcqDispEX) = False Then gf_CashFlowSubGroupForexImport = False : Exit Try
+            If gf_BulkCopy("Trx_CashFlow_SubGroup_Forex_MIAcqDispEX_Restore", dtTrxCashFlowSubGroupForexMIAcqDispEX) = False Then gf_CashFlowSubGroupForexImport = False : GoTo DropRestoreTables
 
             strSQLString = "CREATE TABLE Trx_CashFlow_SubGroup_Forex_MIAcqDispOther_Restore(Fin_CashFlow_SubGroup_Forex_Code Fin_Code_Int NULL, Fin_SubCategoryCode Fin_Code_Int NULL, Fin_CashFlow_Extra_Code Fin_Code_Int NULL, Amount Fin_Value NULL, ExchangeRate Fin_Currency NULL, LocalAmount Fin_Value NULL)"
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("Trx_CashFlow_SubGroup_Forex_MIAcqDispOther_Restore", dtTrxCashFlowSubGroupForexMIAcqDispOther) = False Then gf_CashFlowSubGroupForexImport = False : Exit Try
+            If gf_BulkCopy("Trx_CashFlow_SubGroup_Forex_MIAcqDispOther_Restore", dtTrxCashFlowSubGroupForexMIAcqDispOther) = False Then gf_CashFlowSubGroupForexImport = False : GoTo DropRestoreTables
 
             gf_CreateCommonTblStr("M_Period", strSQLString)
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("M_Period_Restore", dtPeriod) = False Then gf_CashFlowSubGroupForexImport = False : Exit Try
+            If gf_BulkCopy("M_Period_Restore", dtPeriod) = False Then gf_CashFlowSubGroupForexImport = False : GoTo DropRestoreTables
 
             gf_CreateCommonTblStr("M_Entity_Main", strSQLString)
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("M_Entity_Main_Restore", dtEntity) = False Then gf_CashFlowSubGroupForexImport = False : Exit Try
+            If gf_BulkCopy("M_Entity_Main_Restore", dtEntity) = False Then gf_CashFlowSubGroupForexImport = False : GoTo DropRestoreTables
 
             gf_CreateCommonTblStr("M_CashFlow_SubCategory", strSQLString)
             gf_ExecuteDataset(strSQLString)
 
-            If gf_BulkCopy("M_CashFlow_SubCategory_Restore", dtSubCat) = False Then gf_CashFlowSubGroupForexImport = False : Exit Try
+            If gf_BulkCopy("M_CashFlow_SubCategory_Restore", dtSubCat) = False Then gf_CashFlowSubGroupForexImport = False : GoTo DropRestoreTables
 
 
             Dim sqlGroupCode As New SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
@@ -396,6 +398,7 @@ Partial Public Class clsImport
                 End If
             End With
 
+DropRestoreTables:
             strSQLString = strCheckExist
             dtChk = gf_ExecuteDataset(strSQLString)
             gf_DropData(dtChk)
