@@ -129,7 +129,7 @@ Partial Public Class clsImport
 
     ''' <summary>
     ''' Looks up the current company's sub-category key by code and description. Exceptions are
-    ''' swallowed, so callers never see an error from here.
+    ''' passed on to the caller.
     ''' </summary>
     Private Function pf_SubCat(ByRef sSubCategoryCode As String, ByRef sDescription As String) As Integer
         Try
@@ -157,6 +157,7 @@ Partial Public Class clsImport
             End If
 
         Catch ex As Exception
+            Throw
         End Try
     End Function
 
