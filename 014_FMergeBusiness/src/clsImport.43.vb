@@ -36,6 +36,8 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_Main_Restore", dtMInvTELNODORSetupMain) Then
                 gf_InvTELNODORSetup_Detail = False
+                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
+                gf_DropData(lDatasetTemp)
                 Exit Function
             End If
 
@@ -43,6 +45,8 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_Extra_Restore", dtMInvTELNODORSetupExtra) Then
                 gf_InvTELNODORSetup_Detail = False
+                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
+                gf_DropData(lDatasetTemp)
                 Exit Function
             End If
 
@@ -50,6 +54,8 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_COA_LevelFour_Restore", dtCOALevelFour) Then
                 gf_InvTELNODORSetup_Detail = False
+                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
+                gf_DropData(lDatasetTemp)
                 Exit Function
             End If
 
@@ -57,6 +63,8 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_TaxRate_Main_Restore", dtTaxRateMain) Then
                 gf_InvTELNODORSetup_Detail = False
+                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
+                gf_DropData(lDatasetTemp)
                 Exit Function
             End If
 
@@ -64,6 +72,8 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_Tranx_Restore", dtMInvTELNODORSetupTranx) Then
                 gf_InvTELNODORSetup_Detail = False
+                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
+                gf_DropData(lDatasetTemp)
                 Exit Function
             End If
 
@@ -71,6 +81,8 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_Sales_Restore", dtMInvTELNODORSetupSales) Then
                 gf_InvTELNODORSetup_Detail = False
+                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
+                gf_DropData(lDatasetTemp)
                 Exit Function
             End If
 
@@ -78,6 +90,8 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_Costs_Restore", dtMInvTELNODORSetupCosts) Then
                 gf_InvTELNODORSetup_Detail = False
+                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
+                gf_DropData(lDatasetTemp)
                 Exit Function
             End If
 
@@ -85,6 +99,8 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_UnrealProf_Restore", dtMInvTELNODORSetupUnrealProf) Then
                 gf_InvTELNODORSetup_Detail = False
+                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
+                gf_DropData(lDatasetTemp)
                 Exit Function
             End If
 
@@ -92,6 +108,8 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_DTA_Restore", dtMInvTELNODORSetupDTA) Then
                 gf_InvTELNODORSetup_Detail = False
+                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
+                gf_DropData(lDatasetTemp)
                 Exit Function
             End If
 
@@ -99,6 +117,8 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_Disp_Restore", dtMInvTELNODORSetupDisp) Then
                 gf_InvTELNODORSetup_Detail = False
+                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
+                gf_DropData(lDatasetTemp)
                 Exit Function
             End If
 
@@ -106,6 +126,8 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("Trx_InvTELNODOR_Monthly_NCI_Restore", dtTrxInvTELNODORMonthlyNCI) Then
                 gf_InvTELNODORSetup_Detail = False
+                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
+                gf_DropData(lDatasetTemp)
                 Exit Function
             End If
 
@@ -113,6 +135,8 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_Period_Restore", dtPeriod) Then
                 gf_InvTELNODORSetup_Detail = False
+                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
+                gf_DropData(lDatasetTemp)
                 Exit Function
             End If
 
@@ -120,6 +144,8 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_Year_Restore", dtYear) Then
                 gf_InvTELNODORSetup_Detail = False
+                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
+                gf_DropData(lDatasetTemp)
                 Exit Function
             End If
 
