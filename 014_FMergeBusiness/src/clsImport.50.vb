@@ -248,8 +248,8 @@ Partial Public Class clsImport
     ''' </summary>
     Private Function pf_M_InterCoDiv_Detail() As Boolean
         Dim objDs As New DataSet
-        ' This same lookup of restore table names is reused before the work starts, after success,
-        ' after a failed procedure call and in the Catch. Each time, the tables it finds are
+        ' This same lookup of restore table names is reused before the work starts, after any
+        ' failed step, after success and in the Catch. Each time, the tables it finds are
         ' passed to gf_DropData.
         Dim sSQLcmd As String = "SELECT * FROM sys.tables WITH (NOLOCK) WHERE Name IN ('M_InterCoDiv_Main_Restore', 'M_InterCoDiv_Extra_Restore', 'M_InterCoDiv_Jr_Restore', " & _
                  "               'M_InterCoDiv_CFTrfEnt_Restore', 'M_InterCoDiv_CFTrfGrp_Restore', " & _
@@ -278,6 +278,7 @@ Partial Public Class clsImport
             ' Every restore table must be created and filled before the procedure call, because
             ' the procedure receives only the group code.
             If gf_BulkCopy("M_InterCoDiv_Main_Restore", dtMInterCoDivMain) = False Then
+                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
                 Exit Function
             End If
@@ -285,6 +286,7 @@ Partial Public Class clsImport
             sSQLcmd1 = "CREATE TABLE M_InterCoDiv_Extra_Restore(Fin_InterCoDiv_Code Fin_Code_Int NULL, Fin_Interim_COA_Code Fin_Code_Int NULL, Fin_DivInc_COA_Code Fin_Code_Int NULL, Fin_NCI_COA_Code Fin_Code_Int NULL, PropDivAmt Fin_Value NULL, PropDivExRate Fin_Currency NULL, Fin_AmtOwn_COA_Code Fin_Code_Int NULL, AmtOwn Fin_Value NULL, AmtOwnEdit bit NULL, LocalAmtOwn Fin_Value NULL, Fin_OtherPay_COA_Code Fin_Code_Int NULL, OtherPayAmt Fin_Value NULL, OtherPayEdit bit NULL, LocalOtherPay Fin_Value NULL, Fin_AmtOwnBy_COA_Code Fin_Code_Int NULL, AmtOwnBy Fin_Value NULL, AmtOwnByRate Fin_Currency NULL, AmtOwnByEdit bit NULL, LocalAmtOwnBy Fin_Value NULL, Remarks nvarchar(500) NULL)"
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_InterCoDiv_Extra_Restore", dtMInterCoDivExtra) = False Then
+                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
                 Exit Function
             End If
@@ -292,6 +294,7 @@ Partial Public Class clsImport
             sSQLcmd1 = "CREATE TABLE M_InterCoDiv_Jr_Restore(Fin_InterCoDiv_Code Fin_Code_Int NULL, Fin_COA_Code Fin_Code_Int NULL, Debit Fin_Value NULL, Credit Fin_Value NULL, Forex_Rate Fin_Currency NULL, Forex_Debit Fin_Value NULL, Forex_Credit Fin_Value NULL)"
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_InterCoDiv_Jr_Restore", dtMInterCoDivJr) = False Then
+                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
                 Exit Function
             End If
@@ -300,6 +303,7 @@ Partial Public Class clsImport
             sSQLcmd1 = "CREATE TABLE M_InterCoDiv_CFTrfEnt_Restore(Fin_InterCoDiv_Code Fin_Code_Int NULL, DrFin_COA_Code Fin_Code_Int NULL, CrFin_COA_Code Fin_Code_Int NULL, Amount Fin_Value NULL, ExchangeRate Fin_Currency NULL, LocalAmount Fin_Value NULL, ManualRate bit NULL, EquityRate Fin_Currency NULL, ManualEquityRate bit NULL)"
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_InterCoDiv_CFTrfEnt_Restore", dtMInterCoDivCFTrfEnt) = False Then
+                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
                 Exit Function
             End If
@@ -307,6 +311,7 @@ Partial Public Class clsImport
             sSQLcmd1 = "CREATE TABLE M_InterCoDiv_CFTrfGrp_Restore(Fin_InterCoDiv_Code Fin_Code_Int NULL, DrFin_COA_Code Fin_Code_Int NULL, CrFin_COA_Code Fin_Code_Int NULL, Amount Fin_Value NULL)"
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_InterCoDiv_CFTrfGrp_Restore", dtMInterCoDivCFTrfGrp) = False Then
+                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
                 Exit Function
             End If
@@ -314,6 +319,7 @@ Partial Public Class clsImport
             sSQLcmd1 = "CREATE TABLE M_InterCoDiv_CFMovDivPay_Restore(Fin_InterCoDiv_Code Fin_Code_Int NULL, DivPayType Fin_Code_Int NULL, Fin_SubCategoryCode Fin_Code_Int NULL, Fin_TransactionHeaderCode Fin_Code_Int NULL, Amount Fin_Value NULL, ExchangeRate Fin_Currency NULL, LocalAmount Fin_Value NULL, ManualRate bit NULL, EquityRate Fin_Currency NULL, ManualEquityRate bit NULL, FormManualRate bit NULL)"
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_InterCoDiv_CFMovDivPay_Restore", dtMInterCoDivCFMovDivPay) = False Then
+                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
                 Exit Function
             End If
@@ -321,6 +327,7 @@ Partial Public Class clsImport
             sSQLcmd1 = "CREATE TABLE M_InterCoDiv_CFMovDivRec_Restore(Fin_InterCoDiv_Code Fin_Code_Int NULL, DivRecType Fin_Code_Int NULL, Fin_SubCategoryCode Fin_Code_Int NULL, Fin_TransactionHeaderCode Fin_Code_Int NULL, Amount Fin_Value NULL, ExchangeRate Fin_Currency NULL, LocalAmount Fin_Value NULL, ManualRate bit NULL, EquityRate Fin_Currency NULL, ManualEquityRate bit NULL, FormManualRate bit NULL)"
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_InterCoDiv_CFMovDivRec_Restore", dtMInterCoDivCFMovDivRec) = False Then
+                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
                 Exit Function
             End If
@@ -331,6 +338,7 @@ Partial Public Class clsImport
             gf_CreateCommonTblStr("M_Entity_Main", sSQLcmd1)
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_Entity_Main_Restore", dtEntity) = False Then
+                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
                 Exit Function
             End If
@@ -338,6 +346,7 @@ Partial Public Class clsImport
             gf_CreateCommonTblStr("M_CashFlow_SubCategory", sSQLcmd1)
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_CashFlow_SubCategory_Restore", dtSubCat) = False Then
+                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
                 Exit Function
             End If
@@ -345,6 +354,7 @@ Partial Public Class clsImport
             gf_CreateCommonTblStr("M_COA_LevelFour", sSQLcmd1)
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_COA_LevelFour_Restore", dtCOALevelFour) = False Then
+                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
                 Exit Function
             End If
@@ -352,6 +362,7 @@ Partial Public Class clsImport
             gf_CreateCommonTblStr("M_CashFlow_TransactionHeader", sSQLcmd1)
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_CashFlow_TransactionHeader_Restore", dtTransHeader) = False Then
+                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
                 Exit Function
             End If
