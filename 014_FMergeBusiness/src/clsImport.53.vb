@@ -45,6 +45,8 @@ Partial Public Class clsImport
                 ExportError = True
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            ExportError = True
             Return False
         End Try
     End Function
@@ -58,15 +60,20 @@ Partial Public Class clsImport
             If sPassStatus = True Then
                 blnReturn = Decrypt(sImportLocation, sPassword)
                 If blnReturn = True Then
-                    fs = New IO.FileStream(sImportLocation, FileMode.Open)
-                    lDataset.ReadXml(fs)
-                    fs.Close()
-                    Encrypt(sImportLocation, sPassword)
+                    Try
+                        fs = New IO.FileStream(sImportLocation, FileMode.Open)
+                        Using fs
+                            lDataset.ReadXml(fs)
+                        End Using
+                    Finally
+                        Encrypt(sImportLocation, sPassword)
+                    End Try
                 End If
             Else
                 fs = New IO.FileStream(sImportLocation, FileMode.Open)
-                lDataset.ReadXml(fs)
-                fs.Close()
+                Using fs
+                    lDataset.ReadXml(fs)
+                End Using
             End If
             If lDataset.Tables.Count > 0 Then
                 tblCompName = lDataset.Tables(lDataset.Tables.IndexOf("M_GroupProfile"))
