@@ -600,6 +600,7 @@ Partial Public Class clsImport
 
                     End With
             End Select
+            gf_CreateCommonTblStr = True
         Catch ex As Exception
 
         End Try
