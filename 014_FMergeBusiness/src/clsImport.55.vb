@@ -22,6 +22,7 @@ Partial Public Class clsImport
                     End With
                 End If
             End With
+            Return True
         Catch ex As Exception
 
         End Try
@@ -54,8 +55,10 @@ Partial Public Class clsImport
                     End If
                 End If
             End With
+            Return True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
