@@ -47,7 +47,7 @@ Partial Public Class clsImportGroup
 
                     param6.Value = pf_RetrieveSubCategory(lDataset, ltbl.Rows(iCnt).Item("Fin_SubCategoryCode"))
 
-                    param7.Value = ltbl.Rows(iCnt).Item("Fin_COA_Code")
+                    param7.Value = ltbl.Rows(iCnt).Item("Fin_CashFlowCode")
                     param8.Value = ltbl.Rows(iCnt).Item("Schedule_Nine")
                     param9.Value = ltbl.Rows(iCnt).Item("Fin_AccountTypeCode")
                     param10.Value = ltbl.Rows(iCnt).Item("Remarks")
@@ -159,17 +159,18 @@ Partial Public Class clsImportGroup
         Try
             If sPassStatus = True Then
                 If Me.Decrypt(sImportLocation, sPassword) = True Then
-                    Dim fsRead As FileStream = New FileStream(sImportLocation, FileMode.Open)
-                    lDataset.ReadXml(XmlReader.Create(fsRead, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing}))
-                    fsRead.Close()
+                    Using fsRead As FileStream = New FileStream(sImportLocation, FileMode.Open)
+                        lDataset.ReadXml(XmlReader.Create(fsRead, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing}))
+                    End Using
                     Me.Encrypt(sImportLocation, sPassword)
                 End If
             Else
-                Dim fsRead As FileStream = New FileStream(sImportLocation, FileMode.Open)
-                lDataset.ReadXml(XmlReader.Create(fsRead, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing}))
-                fsRead.Close()
+                Using fsRead As FileStream = New FileStream(sImportLocation, FileMode.Open)
+                    lDataset.ReadXml(XmlReader.Create(fsRead, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing}))
+                End Using
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return ""
         End Try
     End Function
@@ -231,6 +232,7 @@ Partial Public Class clsImportGroup
                 Return False
             End Try
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
     End Function
@@ -393,6 +395,7 @@ Public Class clsCurrency
                 dgvCurrency.AllowUserToAddRows = False
                 dgvCurrency.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
             End If
+            Return True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -423,6 +426,7 @@ Public Class clsCurrency
                     gf_ExecuteStoredProcedure(4, lStrStoredProc, param1, param2, param3, param4, param5)
                 Next
             End With
+            Return True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
