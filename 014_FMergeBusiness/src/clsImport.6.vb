@@ -435,14 +435,17 @@ Partial Public Class clsImport
 
 
         Catch ex As Exception
-            ' The Catch repeats the drop. An exception raised during this cleanup is not caught
-            ' here and leaves the function before the error is logged.
-            lStrQuery = lStrExistingTableCheck
-            ldtsList = clsConnection.gf_ExecuteDataset(lStrQuery)
-            gf_DropData(ldtsList)
-
+            ' The Catch logs the error first, then repeats the drop. An exception raised during
+            ' this cleanup is ignored; the next run's check-and-drop removes any tables left.
             gclsError.gf_ErrorHandler(ex, True)
             COASummary = False
+
+            Try
+                lStrQuery = lStrExistingTableCheck
+                ldtsList = clsConnection.gf_ExecuteDataset(lStrQuery)
+                gf_DropData(ldtsList)
+            Catch exDrop As Exception
+            End Try
             Exit Function
         End Try
 
