@@ -176,8 +176,8 @@ Err_Handler:
     ''' <summary>
     ''' Maps a backup Fin_AccountTypeCode to the code of the same account type in the current group,
     ''' matching on AccountTypeCode, Description and Fin_Type. The numeric 0 results become "0"
-    ''' under Option Strict Off. An empty code, a code not in dtAccountType, an empty procedure
-    ''' result or any exception all give "0", and exceptions are not reported.
+    ''' under Option Strict Off. An empty code, a code not in dtAccountType or an empty procedure
+    ''' result gives "0"; an exception is passed on to the caller.
     ''' </summary>
     Private Function pf_AccTypeCode(ByRef sFinAccTypeCode As String) As String
 
@@ -236,7 +236,7 @@ Err_Handler:
             '***Find in temp table***
 
         Catch ex As Exception
-            pf_AccTypeCode = 0
+            Throw
         End Try
 
     End Function
