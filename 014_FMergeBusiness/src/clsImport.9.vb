@@ -205,7 +205,7 @@ Partial Public Class clsImport : Inherits clsData
 
     ''' <summary>
     ''' Returns the local Fin_RatioReport for an exported header code: "" when the code is empty or
-    ''' unresolved, and "0" on error or when there are no header rows.
+    ''' unresolved, and "0" when there are no header rows. Errors pass to the caller.
     ''' </summary>
     Private Function pf_RatioCode(ByRef sFinRatioReport As String) As String
         Try
@@ -228,8 +228,7 @@ Partial Public Class clsImport : Inherits clsData
                 Exit Try
             End If
 
-            ' With no header rows the result stays "0", the same value returned on error. An empty
-            ' input code gives "".
+            ' With no header rows the result stays "0". An empty input code gives "".
             If dtRatioReport.Rows.Count > 0 Then
                 ' Fin_RatioReport is compared as quoted text in the DataTable filter expression,
                 ' and only the first matching header row is used.
@@ -268,8 +267,7 @@ Partial Public Class clsImport : Inherits clsData
             End If
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, True)
-            pf_RatioCode = "0"
+            Throw
         End Try
 
     End Function
