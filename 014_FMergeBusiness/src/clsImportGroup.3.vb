@@ -96,9 +96,7 @@ Partial Public Class clsImportGroup
                         parRegionCode.Value = .Rows(I).Item("RegionCode")
                         parDescription.Value = .Rows(I).Item("Description")
                         parType.Value = .Rows(I).Item("Type")
-                        ' LoginId comes from the imported row here, not from gLoginId as in the
-                        ' other imports.
-                        parLoginId.Value = IsDBNumberNull(.Rows(I).Item("LoginId"))
+                        parLoginId.Value = gLoginId
                         parFinRegionCodeReturn.Direction = ParameterDirection.Output
                         gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, SP, New SqlParameter() {paramGroupCode, parRegionCode, parDescription, _
                                                                                                 parType, parLoginId, parFinRegionCodeReturn})
@@ -353,10 +351,12 @@ Partial Public Class clsImportGroup
 
                     ds = gf_ExecuteDataset(strSql)
 
-                    ' When no map row is found, FinCOAMapCode keeps the code from the previous row
-                    ' (0 on the first row), and the detail rows below are attached to that code.
+                    ' When no map row is found, the map step has failed and no detail rows are
+                    ' attached.
                     If ds.Tables(0).Rows.Count > 0 Then
                         FinCOAMapCode = ds.Tables(0).Rows(0).Item(0)
+                    Else
+                        Return False
                     End If
                     ' Detail rows are picked by the imported COAMap_Code but stored under the
                     ' database's map code. The first detail import that fails ends the loop, so
