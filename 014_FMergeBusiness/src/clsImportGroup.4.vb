@@ -182,13 +182,15 @@ Partial Public Class clsImportGroup
                     pparaReverseType.Value = "TB"
 
                     ' The forex parameters are only set when the entity has a currency above zero.
-                    ' Otherwise they keep whatever an earlier row set, or no value on the first
-                    ' row.
+                    ' Otherwise they are sent as null for that row.
                     If clsExtended.gf_RetrieveCurrency(pparaEntityCode.Value, "") > 0 Then
                         ' The same two box values go to every entity. The P&L rate goes to
                         ' Forex_Rate and the other rate goes to Forex_ClosingRate.
                         pparaForexRate.Value = txtPLCurRate.Text
                         pparaClosingRate.Value = txtCurRate.Text
+                    Else
+                        pparaForexRate.Value = DBNull.Value
+                        pparaClosingRate.Value = DBNull.Value
                     End If
                     clsConnection.gf_ExecuteStoredProcedure(True, _
                       Data.CommandType.StoredProcedure, _
@@ -274,7 +276,8 @@ Partial Public Class clsImportGroup
 
                     ' The sub-group's currency rate is used when a sub-group was resolved, and the
                     ' entity's rate otherwise. A rate that is not above zero is not applied, so
-                    ' dCurRate keeps the value from the previous journal row, or 0 on the first.
+                    ' dCurRate stays 1 for that journal and the amounts are not converted.
+                    dCurRate = 1
                     If IsDBStrNull(SubGroup.Value) > "" Then
                         If clsExtended.gf_RetrieveCurrency(SubGroup.Value, "") > 0 Then
                             dCurRate = clsExtended.gf_RetrieveCurrency(SubGroup.Value, "")
