@@ -136,6 +136,8 @@ Partial Public Class clsImportGroup
                         ' used.
                         If dsFinSumCode.Tables(0).Rows.Count > 0 Then
                             lCurrentFinSumCode = dsFinSumCode.Tables(0).Rows(0).Item(0)
+                        Else
+                            Return False
                         End If
                         Dim intFinSumCode As Integer
                         ' Breakdown rows point to their parent by the summary code used inside the
