@@ -123,9 +123,9 @@ Partial Public Class clsImportGroup
                     If sImportedCashFlowCode = .Rows(i).Item("Fin_CashFlowCode") Then
                         pParam1.Value = sFinCashFlowCode
                         pParam2.Value = pf_RetrieveTransactionHeader(ldataset, .Rows(i).Item("Fin_CashFlowCode"))
-                        ' The imported amount is multiplied by the rate here. For example, 100 at
-                        ' a rate of 4 is stored as 400.
-                        pParam3.Value = clsExtended.IsDBNumberNull(.Rows(i).Item("Amount")) * dCurRate
+                        ' The imported amount is divided by the rate here. For example, 100 at
+                        ' a rate of 4 is stored as 25.
+                        pParam3.Value = clsExtended.IsDBNumberNull(.Rows(i).Item("Amount")) / dCurRate
                         pParam4.Value = dCurRate
                         ' Forex_Amount keeps the unconverted imported amount, next to the rate
                         ' used.
@@ -359,7 +359,7 @@ Partial Public Class clsImportGroup
             End If
 
         Catch ex As Exception
-            pf_RetrieveEntity = False
+            pf_RetrieveEntity = Nothing
             gclsError.gf_ErrorHandler(ex, True)
         End Try
 
@@ -407,7 +407,7 @@ Partial Public Class clsImportGroup
             End If
 
         Catch ex As Exception
-            pf_RetrieveCOALevelTwo = False
+            pf_RetrieveCOALevelTwo = Nothing
             gclsError.gf_ErrorHandler(ex, True)
         End Try
 
