@@ -84,6 +84,7 @@ Partial Public Class clsImportGroup
                 .assemblyName = "ObreRix"
                 .AddFormName = "M_Entity"
             End With
+            gf_IntializeForm = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -143,7 +144,7 @@ Partial Public Class clsImportGroup
                 ' At least one exported period must belong to the current fiscal year
                 ' gCurrentYear.
                 If drTemp.Length = 0 Then
-                    gclsError.gf_ErrorHandler("Invalid year selected,the year is selected should be " & gCompanyCode, MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
+                    gclsError.gf_ErrorHandler("Invalid year selected,the year is selected should be " & gCurrentYear, MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
                     gf_Validate = False : Exit Function
                 End If
 
@@ -244,7 +245,7 @@ Partial Public Class clsImportGroup
                     End If
                 End If
                 If dsTmp.Tables(0).Rows(0)("CountryCustomerSegment") = True Then
-                    If Not dtYear.Rows(0)("CountryCustomerSegment") = True And dtCOAMapHQ.Rows.Count <= 0 And intCustAssets <= 0 Then
+                    If Not dtYear.Rows(0)("CountryCustomerSegment") = True And dtCOAMapHQ.Rows.Count <= 0 And intCountry <= 0 Then
                         gclsError.gf_ErrorHandler("SegmentSyncFailed", MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
                         gf_Validate = False : lblStatus.Text = "" : Exit Function
                     End If
