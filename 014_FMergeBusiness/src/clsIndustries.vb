@@ -50,6 +50,7 @@ Public Class clsIndustries
             dgvSummary.dgvData.Columns("Fin_IndustriesCode").Visible = False
             dgvSummary.dgvData.Columns("IndustriesCode").HeaderText = "Industries Code"
             dgvSummary.dgvData.Columns("IndustriesCode").Width = 170
+            gf_IntializeForm = True
 
 
         Catch ex As Exception
@@ -81,7 +82,7 @@ Public Class clsIndustries
             sIndustryCode = gf_RetrieveCode(sFinCode)
             If gf_AuditTrialInsert(sFormName, "", "", "", sIndustryCode, _
             "", "", "", "", "", "", "", "", "", "Delete", False, "") = False Then
-                Exit Function
+                Return False
             End If
             gf_ExecuteStoredProcedure(CommandType.StoredProcedure, _
                                       strProcedureName, ParamGroupCode, ParamFin_IndustryCode, ParamResultReturn)
@@ -191,6 +192,7 @@ Public Class clsIndustries
                                               ParamCode, _
                                               ParamDesc, _
                                               ParamLoginId, IIf(sFinCode = "", ParamResultReturn, Nothing))
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
@@ -283,6 +285,7 @@ Public Class clsIndustries
             gf_Validate = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
