@@ -242,6 +242,7 @@ Public Class clsIndustry_Transfer
 
             Exit Function
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
