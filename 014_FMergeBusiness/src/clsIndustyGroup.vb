@@ -228,6 +228,7 @@ Public Class clsIndustyGroup
                     clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSqlStatement, SqlParam_FinCode, SqlParam_Fin_IndustriesCode)
                 End If
             Next
+            gf_SaveRecord = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
