@@ -135,6 +135,7 @@ Public Class clsIndustyMainGroup
             prmDeleteRecord(1) = prmFinCode
 
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strQuery, prmDeleteRecord)
+            gf_DeleteRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -298,6 +299,7 @@ Public Class clsIndustyMainGroup
                     Call clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strQuery, prmChild)
                 End If
             Next
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -553,6 +555,7 @@ Public Class clsIndustyMainGroup
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
