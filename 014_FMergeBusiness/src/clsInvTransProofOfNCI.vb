@@ -145,7 +145,7 @@ Public Class clsInvTransProofOfNCI
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, DS, strReportHeader, strDataSetName, strPathJrmxReport, gCompanyName, pgTransactionYearType & " " & cboFromPeriod.Text))
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
