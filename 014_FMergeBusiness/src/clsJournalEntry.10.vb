@@ -169,6 +169,7 @@ Partial Public Class clsJournalEntry
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function 'gf_CheckAutoReversal
 
@@ -349,6 +350,7 @@ Partial Public Class clsJournalEntry
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -375,6 +377,7 @@ Partial Public Class clsJournalEntry
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub 'gf_ProcessReport
