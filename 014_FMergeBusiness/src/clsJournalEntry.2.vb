@@ -360,7 +360,7 @@ Partial Public Class clsJournalEntry
 
     ''' <summary>
     ''' This returns True unless a journal with the same number exists in the current group. Any
-    ''' exception also returns False, which the caller reports as a duplicate number.
+    ''' exception is passed on to the caller.
     ''' </summary>
     Private Overloads Function gf_Validate(ByRef sFinCode As String, ByRef txtJournalNo As FMerge_TextBox) As Boolean
 
@@ -408,7 +408,7 @@ Partial Public Class clsJournalEntry
             End With
 
         Catch ex As Exception
-            gf_Validate = False
+            Throw
         End Try
 
     End Function
