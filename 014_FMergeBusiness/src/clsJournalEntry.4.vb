@@ -412,6 +412,7 @@ Partial Public Class clsJournalEntry
 
 
         Catch ex As Exception
+            ErrorMsg = ex.Message
             Return False
         End Try
     End Function
