@@ -83,7 +83,7 @@ Partial Public Class clsJournalEntry
             txtTotalCredit.Text = 0
 
             For cntRow = 0 To dgvDetails.Rows.Count - 1
-                If CStr(dgvDetails.Rows.Item(0).Cells(0).Value) > "" Then
+                If CStr(dgvDetails.Rows.Item(cntRow).Cells(0).Value) > "" Then
                     If Not dgvDetails.Rows(cntRow).Cells(2).Value Is Nothing And Not IsDBNull(dgvDetails.Rows(cntRow).Cells(2).Value) Then
                         txtTotalDebit.Text = CDbl(txtTotalDebit.Text) + IsDBNumberNull(dgvDetails.Rows(cntRow).Cells(2).Value)
                     End If
@@ -145,12 +145,12 @@ Partial Public Class clsJournalEntry
                     .Columns.Insert(5, New FMerge_DataGridViewEntry.LookupColumn)
                     .Columns(5).HeaderText = "Customer Location"
                     .Columns(5).Tag = "Fin_CountryCode"
-                    .Columns(5).Width = Len(.Columns(4).HeaderText) * 10
+                    .Columns(5).Width = Len(.Columns(5).HeaderText) * 10
 
                     .Columns.Insert(6, New FMerge_DataGridViewEntry.LookupColumn)
                     .Columns(6).HeaderText = "Country Asset"
                     .Columns(6).Tag = "Fin_CountryCode"
-                    .Columns(6).Width = Len(.Columns(4).HeaderText) * 10
+                    .Columns(6).Width = Len(.Columns(6).HeaderText) * 10
 
                 Else
                     ' Columns are removed highest index first so that each RemoveAt still finds
