@@ -214,6 +214,7 @@ Partial Public Class clsJournalEntry
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
