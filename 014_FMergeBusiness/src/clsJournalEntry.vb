@@ -156,7 +156,7 @@ Partial Public Class clsJournalEntry
                     .Columns.Insert(6, New FMerge_DataGridViewEntry.LookupColumn)
                     .Columns(6).HeaderText = "Assets Location"
                     .Columns(6).Tag = "Fin_CountryCode"
-                    .Columns(6).Width = Len(.Columns(5).HeaderText) * 7
+                    .Columns(6).Width = Len(.Columns(6).HeaderText) * 7
                 End If
             End With
         Catch ex As Exception
@@ -331,26 +331,27 @@ Partial Public Class clsJournalEntry
                             If .Rows(0)("Fin_JournalCode") = sFinCode Then
                                 blnEnableControl = False
                                 chkAutoReversal.Checked = False
-                                chkReclassType.Checked = False
+                                If chkReclassType IsNot Nothing Then chkReclassType.Checked = False
                                 chkAutoReversal.Enabled = False
-                                chkReclassType.Enabled = False
+                                If chkReclassType IsNot Nothing Then chkReclassType.Enabled = False
                             Else
                                 blnEnableControl = True
                                 ' A reclassType of 1 means a reclass. Any other value is treated
                                 ' as an auto-reversal.
                                 If IsDBNumberNothing(.Rows(0)("reclassType")) = 1 Then
-                                    chkReclassType.Checked = True
+                                    If chkReclassType IsNot Nothing Then chkReclassType.Checked = True
                                     chkAutoReversal.Checked = False
                                 Else
                                     chkAutoReversal.Checked = True
-                                    chkReclassType.Checked = False
+                                    If chkReclassType IsNot Nothing Then chkReclassType.Checked = False
                                 End If
                             End If
 
                         Else
-                            ' With no auto-reversal row the reclass box is left as it was.
+                            ' With no auto-reversal row both boxes are cleared.
                             blnEnableControl = True
                             chkAutoReversal.Checked = False
+                            If chkReclassType IsNot Nothing Then chkReclassType.Checked = False
 
                         End If
                     End With
@@ -374,8 +375,8 @@ Partial Public Class clsJournalEntry
         Try
             Dim i As Integer
             Dim dgRow As DataGridViewRow
-            ' Set to True up front. A failure only turns it False, and nothing is shown to the
-            ' user.
+            ' Set to True up front. A failure turns it False, and the error handler reports it to
+            ' the user.
             gf_RetrieveRecord = True
 
             Dim dsData As New DataSet
@@ -433,6 +434,7 @@ Partial Public Class clsJournalEntry
 
         Catch ex As Exception
             gf_RetrieveRecord = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
 
