@@ -81,12 +81,11 @@ Partial Public Class clsJournalEntryAddSgmt
                 End If
             End With
 
-            ' A next code other than "0" marks a linked follow-up entry. The reminder box is
-            ' set again from the reminder table just below.
+            ' A next code other than "0" marks a linked follow-up entry.
             If sNextFinCode <> "0" Then
                 chkAutomation.Checked = True
             Else
-                chkReminder.Checked = False
+                chkAutomation.Checked = False
             End If
 
             'Reminder
