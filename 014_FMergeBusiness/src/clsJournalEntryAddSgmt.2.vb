@@ -110,7 +110,7 @@ Partial Public Class clsJournalEntryAddSgmt
             End If
 
             If cboLevelFour.Text.Trim = "" Then
-                ErrorProvider.SetError(cboSegmentType, resourcesError.GetString("NoLevelFourCOA"))
+                ErrorProvider.SetError(cboLevelFour, resourcesError.GetString("NoLevelFourCOA"))
                 Return False
             End If
 
