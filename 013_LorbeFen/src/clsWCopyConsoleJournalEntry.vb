@@ -50,6 +50,8 @@ Public Class clsWCopyConsoleJournalEntry
             gf_retrieveLookUpPeriod(cboPeriod, "")
             lblPeriod.Text = pgTransactionYearType
 
+            gf_IntializeForm = True
+
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
             gf_IntializeForm = False
@@ -87,7 +89,7 @@ Public Class clsWCopyConsoleJournalEntry
             ' formats must change together.
             str = "SELECT Fin_BudgetJournalCode, JournalNo FROM Trx_Budget_Journal_Main " & _
                   " WITH (NOLOCK) WHERE GroupCode='" & GroupId & "' AND SubGroupCode = '" & Replace(cboGroup.Text("Fin_BudgetReportingCode"), "'", "''") & "' AND " & _
-                  "      JournalDate= CONVERT(DATETIME, CONVERT(CHAR(25), '" & Format(dtpDate.Value, "dd MMM yyyy") & "', 106)) AND " & _
+                  "      JournalDate= CONVERT(DATETIME, CONVERT(CHAR(25), '" & dtpDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "', 106)) AND " & _
                   "      AggregateCode ='" & sAggCode1.Replace("'", "''") & "' " & _
                   "AND JournalType = 'J' "
 
