@@ -115,7 +115,7 @@ Public Class Trx_CustomReport_Detail
                             intError = intError + 1
                         End If
                         ' One row can add up to three errors. Any error at all cancels the save.
-                        If .Cells("RangeTo").Value < .Cells("RangeFrom").Value Then
+                        If Val(clsExtended.IsDBStrNull(.Cells("RangeTo").Value)) < Val(clsExtended.IsDBStrNull(.Cells("RangeFrom").Value)) Then
                             .Cells("RangeTo").ErrorText = "Invalid Range, To Range must equal or greater than From Range"
                             intError = intError + 1
                         End If
