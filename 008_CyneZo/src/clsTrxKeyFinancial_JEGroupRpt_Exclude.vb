@@ -1105,6 +1105,8 @@ Public Class clsTrxKeyFinancial_JEGroupRpt_Exclude : Inherits FMergeBusiness.cls
                                 Else
                                     .Rows(workRow).Visible = False
                                 End If
+                            Else
+                                .Rows(workRow).Visible = True
                             End If
 
                         Else
