@@ -56,6 +56,7 @@ Public Class clsWCopyJournalEntryData
             FMergeBusiness.clsExtended.gf_retrieveLookUpPeriod(cboPeriod)
 
             lblPeriod.Text = pgTransactionYearType
+            gf_IntializeForm = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
