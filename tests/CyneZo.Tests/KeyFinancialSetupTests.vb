@@ -35,4 +35,24 @@ Public Class KeyFinancialSetupTests
         Assert.True(col.Width >= TextRenderer.MeasureText(col.HeaderText, dgv.ColumnHeadersDefaultCellStyle.Font).Width)
     End Sub
 
+    ''' <summary>
+    ''' With Show All unticked and both the reporting group and journal filters cleared, the
+    ''' exclusion listing shows again the rows an earlier filter hid.
+    ''' </summary>
+    <Fact>
+    Public Sub ExclusionListingShowsEveryRowWhenBothFiltersAreCleared()
+        Dim dgListing As New DrateTix.FMerge_DataGridViewEntry
+        dgListing.AllowUserToAddRows = False
+        dgListing.Columns.Add("Group", "Reporting Group")
+        dgListing.Columns.Add("JournalNo", "Journal No")
+        dgListing.Rows.Add("RG1", "J001")
+        dgListing.Rows(0).Cells("Group").Tag = "1"
+        dgListing.Rows(0).Cells("JournalNo").Tag = "7"
+        dgListing.Rows(0).Visible = False
+
+        Call New CyneZo.clsTrxKeyFinancial_JEGroupRpt_Exclude().gf_CheckShowAll(dgListing, New CheckBox, New DrateTix.FMerge_LookUp, New DrateTix.FMerge_LookUp)
+
+        Assert.True(dgListing.Rows(0).Visible)
+    End Sub
+
 End Class

@@ -31,4 +31,30 @@ Public Class CustomReportFormulaTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' An extra range of a custom row from account 5 to account 10 runs upwards, so the check of the
+    ''' custom report layout accepts it.
+    ''' </summary>
+    <Fact>
+    Public Sub LayoutCheck_ExtraRangeFiveToTen_IsAccepted()
+        Using dgCriteria As New DrateTix.FMerge_DataGridViewEntry
+            For Each sName As String In New String() {"RangeType", "FromRange", "ToRange", "Nature", "HeaderDesc", "FooterDesc", "Total", "Formula", "Hightlight", "No", "Edit"}
+                dgCriteria.Columns.Add(sName, sName)
+            Next
+            dgCriteria.Rows.Add()
+            dgCriteria.Rows(0).Cells("RangeType").Tag = "Custom"
+            dgCriteria.Rows(0).Cells("HeaderDesc").Value = "Other income"
+            dgCriteria.Rows(0).Cells("No").Value = 1
+
+            Dim dtblExtra As New DataTable
+            dtblExtra.Columns.Add("RangeRow", GetType(Integer))
+            dtblExtra.Columns.Add("Line", GetType(Integer))
+            dtblExtra.Columns.Add("RangeFrom", GetType(String))
+            dtblExtra.Columns.Add("RangeTo", GetType(String))
+            dtblExtra.Rows.Add(1, 1, "5", "10")
+
+            Assert.True(New FMerge_ReportCustom.clsW_CustomReport().gf_Validate(dgCriteria, "PL", dtblExtra))
+        End Using
+    End Sub
+
 End Class
