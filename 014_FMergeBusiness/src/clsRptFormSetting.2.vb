@@ -66,7 +66,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -176,7 +176,7 @@ Partial Public Class clsRptFormSetting
             ' the same sFormName.
             gf_SaveDataTableDetail(dgReportList, "Select", dtDetail, sFormName, "Fin_CustomReport")
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
 
@@ -254,7 +254,7 @@ Partial Public Class clsRptFormSetting
             End With
             gf_SaveDataTableDetail(dgReportList, "Select", dtDetail, sFormName, "Fin_CustomReport")
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -335,7 +335,7 @@ Partial Public Class clsRptFormSetting
             End With
             gf_SaveDataTableDetail(dgReportList, "Select", dtDetail, sFormName, "Fin_CustomReport")
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 #End Region
@@ -423,7 +423,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -509,7 +509,7 @@ Partial Public Class clsRptFormSetting
             End With
             gf_SaveDataTableDetail(dgReportList, "Select", dtDetail, sFormName, "Fin_CustomReport")
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 

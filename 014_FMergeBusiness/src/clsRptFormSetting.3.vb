@@ -15,8 +15,7 @@ Partial Public Class clsRptFormSetting
                               ByRef dgReportList As FMerge_DataGridViewEntry, ByRef chkCustomDetailTotalOnly As CheckBox)
         ' gs_Save_Rpt_Reports_BSForex writes seven option rows for sFormName into the table
         ' returned for True. It then passes dgReportList to gf_SaveDataTableDetail with the table
-        ' returned for False. Any exception is caught and dropped, so a caller cannot tell whether
-        ' the save happened.
+        ' returned for False. Any exception is reported here and not passed to the caller.
         Try
             Dim dt As DataTable
             Dim dt_CR As DataTable
@@ -82,6 +81,7 @@ Partial Public Class clsRptFormSetting
             'Save dt_CR
             gf_SaveDataTableDetail(dgReportList, "Select", dt_CR, sFormName, "Fin_CustomReport")
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -145,6 +145,7 @@ Partial Public Class clsRptFormSetting
             'Save dt_CR
             gf_SaveDataTableDetail(dgReportList, "Select", dt_CR, sFormName, "Fin_CustomReport")
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     'CashFlowStatement on 13 Nov 2015
@@ -218,6 +219,7 @@ Partial Public Class clsRptFormSetting
                 Next
             End With 'For Table dt (BEGIN and END)
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -321,6 +323,7 @@ Partial Public Class clsRptFormSetting
             End With 'For Table dt (BEGIN and END)
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -385,6 +388,7 @@ Partial Public Class clsRptFormSetting
             'Save dt_CR
             gf_SaveDataTableDetail(dgReportList, "Select", dt_CR, sFormName, "Fin_CustomReport")
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -442,6 +446,7 @@ Partial Public Class clsRptFormSetting
                 Next
             End With 'For Table dt (BEGIN and END)
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 End Class

@@ -6,7 +6,7 @@ Partial Public Class clsRptFormSetting
     ''' of the Select Case below.
     ''' </summary>
     Public Shared Sub gs_Save_Rpt_Reports_DisclosureItems(ByRef sFormName As String, ByRef rdYearToPeriod As System.Windows.Forms.RadioButton, ByRef rdYearToQuarter As System.Windows.Forms.RadioButton, ByRef rdYearToDate As System.Windows.Forms.RadioButton, ByRef rdAnalysisYearly As System.Windows.Forms.RadioButton, ByRef rdAnalysisQuarterly As System.Windows.Forms.RadioButton, ByRef rdAnalysisComparison As System.Windows.Forms.RadioButton, ByRef rdAnalysisComparisonYTD As System.Windows.Forms.RadioButton, ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef cboLevel As FMerge_LookUp, ByRef chkRemoveZero As System.Windows.Forms.CheckBox, ByRef chkShowDetail As System.Windows.Forms.CheckBox, ByRef rdMultipleQuarterly As System.Windows.Forms.RadioButton)
-        ' Any exception inside this block is caught and not rethrown, so the caller gets no
+        ' Any exception inside this block is reported and not rethrown, so the caller gets no
         ' indication that the save stopped part way.
         Try
 
@@ -71,6 +71,7 @@ Partial Public Class clsRptFormSetting
                 Next
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -118,6 +119,7 @@ Partial Public Class clsRptFormSetting
                 Next
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -189,6 +191,7 @@ Partial Public Class clsRptFormSetting
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -233,6 +236,7 @@ Partial Public Class clsRptFormSetting
                 Next
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -287,6 +291,7 @@ Partial Public Class clsRptFormSetting
             ' rows exist.
             gf_SaveDataTableDetail(dgReportList, "Select", dtHeader, sFormName, "Fin_CustomReport")
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -351,6 +356,7 @@ Partial Public Class clsRptFormSetting
             gf_SaveDataTableDetail(dgReportList, "Select", dtHeader, sFormName, "Fin_RatioReport")
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -386,6 +392,7 @@ Partial Public Class clsRptFormSetting
                 Next
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 End Class

@@ -69,6 +69,7 @@ Partial Public Class clsRptFormSetting
                 Next i
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -117,6 +118,7 @@ Partial Public Class clsRptFormSetting
                 Next i
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -150,6 +152,7 @@ Partial Public Class clsRptFormSetting
                 Next i
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -193,6 +196,7 @@ Partial Public Class clsRptFormSetting
                 Next i
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -224,6 +228,7 @@ Partial Public Class clsRptFormSetting
                 Next i
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -258,6 +263,7 @@ Partial Public Class clsRptFormSetting
                 Next i
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -291,6 +297,7 @@ Partial Public Class clsRptFormSetting
                 Next i
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -323,6 +330,7 @@ Partial Public Class clsRptFormSetting
                 Next i
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -356,6 +364,7 @@ Partial Public Class clsRptFormSetting
                 Next i
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -392,6 +401,7 @@ Partial Public Class clsRptFormSetting
                 Next i
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -434,6 +444,7 @@ Partial Public Class clsRptFormSetting
 
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -481,6 +492,7 @@ Partial Public Class clsRptFormSetting
                 Next i
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -511,6 +523,7 @@ Partial Public Class clsRptFormSetting
                 Next i
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 

@@ -89,6 +89,7 @@ Partial Public Class clsRptFormSetting
             End With
             
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -174,6 +175,7 @@ Partial Public Class clsRptFormSetting
             gf_SaveDataTableDetail(dgReportList, "Select", tbDet, sFormName, "Fin_CustomReport")
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -219,6 +221,7 @@ Partial Public Class clsRptFormSetting
             End With
             
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -255,6 +258,7 @@ Partial Public Class clsRptFormSetting
             End With
             
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -298,6 +302,7 @@ Partial Public Class clsRptFormSetting
             End With
             
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -340,6 +345,7 @@ Partial Public Class clsRptFormSetting
             End With
             
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -396,6 +402,7 @@ Partial Public Class clsRptFormSetting
             End With
             
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -432,6 +439,7 @@ Partial Public Class clsRptFormSetting
             End With
             
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -472,6 +480,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -506,6 +515,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -543,6 +553,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -594,6 +605,7 @@ Partial Public Class clsRptFormSetting
             End With
             gf_SaveDataTableDetail(dgReportList, "Select", tbDetail, sFormName, "Fin_BI_KeyFinancial_Item_Code")
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -656,6 +668,7 @@ Partial Public Class clsRptFormSetting
             End With
             gf_SaveDataTableDetail(dgReportList, "Select", tbDetail, sFormName, "Fin_BI_KeyFinancial_Item_Code")
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -676,6 +689,7 @@ Partial Public Class clsRptFormSetting
             tb.Rows(iRowCnt).Item("FormName") = sFormName
             gs_AsignFMerge_LookUpData(cboEntity, tb, iRowCnt, "Fin_Entity_Main_Code")
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -708,6 +722,7 @@ Partial Public Class clsRptFormSetting
                 Next
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 

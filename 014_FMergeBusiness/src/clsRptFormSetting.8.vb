@@ -54,6 +54,7 @@ Partial Public Class clsRptFormSetting
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -127,6 +128,7 @@ Partial Public Class clsRptFormSetting
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -167,6 +169,7 @@ Partial Public Class clsRptFormSetting
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -205,6 +208,7 @@ Partial Public Class clsRptFormSetting
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -253,6 +257,7 @@ Partial Public Class clsRptFormSetting
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -293,6 +298,7 @@ Partial Public Class clsRptFormSetting
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -333,6 +339,7 @@ Partial Public Class clsRptFormSetting
                 Next
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -387,6 +394,7 @@ Partial Public Class clsRptFormSetting
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -433,6 +441,7 @@ Partial Public Class clsRptFormSetting
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -470,6 +479,7 @@ Partial Public Class clsRptFormSetting
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -515,6 +525,7 @@ Partial Public Class clsRptFormSetting
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 End Class

@@ -61,7 +61,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -114,7 +114,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -161,7 +161,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -208,7 +208,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -260,7 +260,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -311,7 +311,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -357,7 +357,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -412,7 +412,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub

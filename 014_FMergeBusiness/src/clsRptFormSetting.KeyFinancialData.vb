@@ -58,6 +58,7 @@ Partial Public Class clsRptFormSetting
             End With
             gf_SaveDataTableDetail(dgReportList, "Select", tbDetail, sFormName, "Fin_BI_KeyFinancial_Item_Code")
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 End Class

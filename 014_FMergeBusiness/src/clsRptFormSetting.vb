@@ -491,7 +491,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -531,7 +531,7 @@ Partial Public Class clsRptFormSetting
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 

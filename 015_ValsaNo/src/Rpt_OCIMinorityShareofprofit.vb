@@ -9,7 +9,7 @@ Public Class Rpt_OCIMinorityShareofprofit
     ' Save control(s) on closing form(s) and Set Default Text Value on Form Load
     Private Sub Rpt_OCIMinorityShareofprofit_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        ' Any failure while saving is swallowed so that closing the form is never blocked.
+        ' A failure while saving never blocks closing the form.
         Try
             If chkSaveUponClosing.Checked = True Then
                 ' Only the group and holding company are saved; the periods are not restored on

@@ -9,8 +9,8 @@ Public Class Rpt_OtherCategory_Import
     Private Sub Rpt_OtherCategory_Import_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Try
             If chkSaveUponClosing.Checked = True Then
-                ' Only the entity lookup is passed for saving. Any error here is swallowed, so a
-                ' failed save never stops the window from closing.
+                ' Only the entity lookup is passed for saving. A failed save never stops the
+                ' window from closing.
                 clsRptFormSetting.gs_Save_Rpt_OtherCategory_Import(Me.Name, cboEntity)
                 clsRptFormSetting.gf_SaveDataSet()
             End If
