@@ -522,10 +522,10 @@ ByRef lblFromPeriod As Label) As Boolean
                 strReportTitle = "Entity Financial Position Variance Analysis"
                 sSelGroup = cboEntity.Text
 
-                ' In the condensed report @FinEntity is taken from cboGroup in both branches: its
-                ' Fin_Entity_Main_Code column when no reporting group is chosen, otherwise the
-                ' reporting group code, which also goes to @intBudgetRptGrp.
-                SP_Parameters_EntityCode.Value() = cboGroup.Text("Fin_Entity_Main_Code")
+                ' In the condensed report @FinEntity is the chosen entity's code when no reporting
+                ' group is chosen, otherwise the reporting group code, which also goes to
+                ' @intBudgetRptGrp.
+                SP_Parameters_EntityCode.Value() = cboEntity.Text("Fin_Entity_Main_Code")
                 SP_Parameters_BudgetRptGrp.Value() = 0
             Else
 

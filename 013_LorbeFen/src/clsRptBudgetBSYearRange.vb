@@ -426,14 +426,14 @@ Public Class clsRptBudgetBSYearRange
             prmFinGroup = New SqlParameter("@FinGroup", SqlDbType.Int)
             prmFinGroup.Value = intGroupId
 
-            ' An empty Fin_BudgetReportingCode means the selected row is a single entity. In that
-            ' case @FinEntity takes its entity code and the budget reporting group is 0. Otherwise
+            ' An empty Fin_BudgetReportingCode means no reporting group is chosen. In that case
+            ' @FinEntity takes the chosen entity's code and the budget reporting group is 0. Otherwise
             ' the reporting code fills both @FinEntity and @intBudgetRptGrp.
             If cboGroup.Text("Fin_BudgetReportingCode") = "" Then 'Entity
                 strRptTitle = "Entity Financial Position Variance Analysis"
                 strRptEntity = cboEntity.Text
                 prmFinEntity = New SqlParameter("@FinEntity", SqlDbType.Int)
-                prmFinEntity.Value = cboGroup.Text("Fin_Entity_Main_Code")
+                prmFinEntity.Value = cboEntity.Text("Fin_Entity_Main_Code")
                 prmBudgetRptGrp = New SqlParameter("@intBudgetRptGrp", SqlDbType.Int)
                 prmBudgetRptGrp.Value = 0
             Else 'Group
