@@ -67,7 +67,11 @@ Public Class Rpt_BudgetJr_RptGrp_OmittedErrorTrack
             ' This runs after the lookups are initialized, so the previous settings are applied on
             ' top of them.
             clsRptFormSetting.FormLoad_PreviousFormSetting(Me, Me.Name, False)
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+        End Try
 
+        Try
             ''Validate Access Viewing For Current Login            
             Dim IsAccessAllowToForm As Boolean = False
             IsAccessAllowToForm = clsData.gf_ValidateAllowViewForm("BudgetRpt", clsData.UserGroupId, True)
