@@ -278,6 +278,9 @@ Public Class Rpt_Budget_CompareTB
             If prdTemp.Name = "rdAnalysisQuarterly" Then
                 chkCompare.Checked = True
                 chkCompare.Enabled = False
+            Else
+                chkCompare.Checked = False
+                chkCompare.Enabled = False
             End If
         Else
             chkCompare.Checked = False
