@@ -6,8 +6,7 @@ Public Class Rpt_Budget_BSYearRange
 
     Private pclsBudget_BS As New clsBudget_BS
     ''' <summary>
-    ''' This is a separate, never-shown Form, so the wait cursor set in ProcessClick changes that
-    ''' form's cursor, not this screen's.
+    ''' This is a separate, never-shown Form, passed to the report as its parent.
     ''' </summary>
     Private fMdiForm As New Form
     Public ErrorProvider As New ErrorProvider
@@ -25,7 +24,7 @@ Public Class Rpt_Budget_BSYearRange
             If Me.pclsRptBudgetBSYearRange.gf_Validate(ErrorProvider, cboFromYear, cboToYear, cboReportingPeriod, cboReportingPeriodLatestYr,
                                 cboGroup, cboEntity, cboLevel, cboPlan, dgReportList, pintMonth) = True Then
                 If Me.pclsBudget_BS.gf_Validate(ErrorProvider, cboAdjustmentGroup, chkActualEqualBudget, cboView) = True Then
-                    fMdiForm.Cursor = Cursors.WaitCursor
+                    Me.Cursor = Cursors.WaitCursor
                     thrd.Priority = Threading.ThreadPriority.Highest
                     thrd.IsBackground = True
                     ' The progress thread starts only after validation passes. As a background
@@ -38,7 +37,7 @@ Public Class Rpt_Budget_BSYearRange
                                                                 cboReportingPeriodLatestYr, cboGroup, cboEntity, chkRemoveZero, chkShowDetail, cboLevel,
                                                                 pintMonth, chkPriorYear, chkPercentage, chkPreviousM, cboPlan,
                                                                 cboAdjustmentGroup, chkActualEqualBudget, cboView, chkYearLeft, chkCustomDetailTotalOnly)
-                    fMdiForm.Cursor = Cursors.Default
+                    Me.Cursor = Cursors.Default
                     ' This lets pending messages, such as the cursor reset, be handled before the
                     ' loading circle stops.
                     System.Windows.Forms.Application.DoEvents()
@@ -48,7 +47,7 @@ Public Class Rpt_Budget_BSYearRange
             Exit Sub
         Catch ex As Exception
             ' On failure the cursor is restored, the loading circle stopped and the error shown.
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try
@@ -68,7 +67,7 @@ Public Class Rpt_Budget_BSYearRange
                 clsRptFormSetting.gf_SaveDataSet()
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub Rpt_Budget_BSYearRange_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
