@@ -487,7 +487,7 @@ Public Class Rpt_Budget
                         ' The progress thread is started only after both validations pass; on
                         ' failure it is created but never started. IsBackground keeps it from
                         ' holding the process open.
-                        fMdiForm.Cursor = Cursors.WaitCursor
+                        Me.Cursor = Cursors.WaitCursor
                         m_thdProcessBar.Priority = System.Threading.ThreadPriority.Highest
                         m_thdProcessBar.IsBackground = True
                         m_thdProcessBar.Start()
@@ -653,7 +653,7 @@ Public Class Rpt_Budget
 
                         ' Reached only when both validations pass. The Catch below also stops the
                         ' loading circle and shows the error.
-                        fMdiForm.Cursor = Cursors.Default
+                        Me.Cursor = Cursors.Default
                         SplashFrom.LoadingCircle1.Active = False
                         Application.DoEvents()
                     End If
@@ -661,7 +661,7 @@ Public Class Rpt_Budget
                 End If
             End With
         Catch ex As Exception
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try

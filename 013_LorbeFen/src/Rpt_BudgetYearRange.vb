@@ -328,7 +328,7 @@ Public Class Rpt_BudgetYearRange
             If pblnResult Then
                 Dim pblnGenReport As Boolean = Me.pclsBudget_BS.gf_Validate(Me.ErrorProvider, Me.cboAdjustmentGroup, Me.chkActualEqualBudget, Me.cboView)
                 If pblnGenReport Then
-                    Me.fMdiForm.Cursor = Cursors.WaitCursor
+                    Me.Cursor = Cursors.WaitCursor
                     ThreadProcessBar.Priority = Threading.ThreadPriority.Highest
                     ' As a background thread it does not keep the process alive after the form's
                     ' work ends.
@@ -343,7 +343,7 @@ Public Class Rpt_BudgetYearRange
                         Call pclsRptBudgetYearRange.gf_ProcessReportYearRange(Me.fMdiForm, New MelbeTor.Rpt_Container, Me.cboFromYear, Me.cboToYear, Me.cboReportingPeriod, Me.cboReportingPeriodLatestYr, Me.cboGroup, Me.cboEntity, Me.chkRemoveZero, Me.chkShowDetail, Me.cboLevel, Me.rdYearToQuarter, pintStatus, Me.chkPriorYear, Me.chkPercentage, Me.chkPreviousM, Me.cboAdjustmentGroup, Me.chkActualEqualBudget, Me.cboView, Me.cboPlan.Text("Fin_BudgetPlan_Code"), Me.chkYearLeft, chkCustomDetailTotalOnly)
                     End If
 
-                    Me.fMdiForm.Cursor = Cursors.Default
+                    Me.Cursor = Cursors.Default
                     SplashFrom.LoadingCircle1.Active = False
                     ' Lets the UI process pending messages so the cursor and loading circle reset
                     ' show at once.
@@ -352,7 +352,7 @@ Public Class Rpt_BudgetYearRange
             End If
         Catch ex As Exception
             ' On failure the cursor is reset, the loading circle stopped and the error shown.
-            Me.fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try

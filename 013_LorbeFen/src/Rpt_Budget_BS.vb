@@ -17,7 +17,7 @@ Public Class Rpt_Budget_BS
     Private pclsBudget_BS As New clsBudget_BS
 
     ''' <summary>
-    ''' This form is only a cursor target and a report parent. It is never shown here.
+    ''' This form is only a report parent. It is never shown here.
     ''' </summary>
     Dim fMdiForm As New Form
     Public ErrorProvider As New ErrorProvider
@@ -40,7 +40,7 @@ Public Class Rpt_Budget_BS
                 If .gf_Validate(ErrorProvider, cboFromPeriod, cboGroup, cboEntity, cboLevel, cboPlan, dgReportList, intError) Then
                     If .gf_Validate(ErrorProvider, cboAdjustmentGroup, chkActualEqualBudget, cboView) Then
 
-                        fMdiForm.Cursor = Cursors.WaitCursor
+                        Me.Cursor = Cursors.WaitCursor
 
                         trd.Priority = System.Threading.ThreadPriority.Highest
                         trd.IsBackground = True
@@ -71,7 +71,7 @@ Public Class Rpt_Budget_BS
 
                         ' Reached only after the report call returns. On an exception, the Catch
                         ' restores the cursor, stops the loading circle and shows the error.
-                        fMdiForm.Cursor = Cursors.Default
+                        Me.Cursor = Cursors.Default
                         Application.DoEvents()
                         GlobalModule.SplashFrom.LoadingCircle1.Active = False
                     End If
@@ -79,7 +79,7 @@ Public Class Rpt_Budget_BS
             End With
 
         Catch ex As Exception
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try

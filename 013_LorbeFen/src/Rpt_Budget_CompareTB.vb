@@ -304,7 +304,7 @@ Public Class Rpt_Budget_CompareTB
 
             With pclsBudgetCompareTBReport
                 If .gf_Validate(ErrorProvider, Me.cboFromPeriod, Me.cboGroup, Me.cboEntity, Me.cboLevel, Me.cboPlanFrom, Me.cboPlanTo) Then
-                    fMdiForm.Cursor = Cursors.WaitCursor
+                    Me.Cursor = Cursors.WaitCursor
                     ' Highest priority keeps the progress display responsive while the report is
                     ' built on the UI thread.
                     th1.Priority = System.Threading.ThreadPriority.Highest
@@ -342,14 +342,14 @@ Public Class Rpt_Budget_CompareTB
                     End If
                     ' gf_ProcessReport runs on this thread, so the wait cursor and splash stay
                     ' active until the report call returns.
-                    fMdiForm.Cursor = Cursors.Default
+                    Me.Cursor = Cursors.Default
                     SplashFrom.LoadingCircle1.Active = False
                     ' Lets the UI repaint after the splash is turned off.
                     Application.DoEvents()
                 End If
             End With
         Catch ex As Exception
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try

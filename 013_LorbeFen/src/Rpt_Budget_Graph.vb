@@ -50,7 +50,7 @@ Public Class Rpt_Budget_Graph
         Try
             Dim llngError As Integer = 0
             If pclsBudgetReport.gf_Validate(Me.ErrorProvider, cboFromPeriod, cboGroup, cboEntity, cboLevel, dgReportList, llngError, cboPlan, Nothing, Nothing, False) Then
-                fMdiForm.Cursor = Cursors.WaitCursor
+                Me.Cursor = Cursors.WaitCursor
 
                 th.Priority = ThreadPriority.Highest
                 ' A background thread will not keep the application running if the form or program
@@ -75,12 +75,12 @@ Public Class Rpt_Budget_Graph
                     End If
                 End If
 
-                fMdiForm.Cursor = Cursors.Default
+                Me.Cursor = Cursors.Default
                 SplashFrom.LoadingCircle1.Active = False
                 Application.DoEvents()
             End If
         Catch ex As Exception
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try
