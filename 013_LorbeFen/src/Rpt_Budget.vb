@@ -16,8 +16,8 @@ Public Class Rpt_Budget
 
     Public Overridable Sub Rpt_Budget_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Try
-            ' Settings are saved only when the user asks for it. The Catch swallows any failure,
-            ' so a save error never stops the form from closing.
+            ' Settings are saved only when the user asks for it. A save error is shown, and the
+            ' form still closes.
             If chkSaveUponClosing.Checked = True Then
                 ' The controls are passed by position and must stay in the order
                 ' gs_Save_Rpt_Budget expects. chkCompare is not among them.
@@ -41,6 +41,7 @@ Public Class Rpt_Budget
                 FMergeBusiness.clsRptFormSetting.gf_SaveDataSet()
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub Close_Click() Handles tlbBsForm.ToolBarbtnClose_Click

@@ -56,7 +56,7 @@ Public Class Rpt_BudgetJr_RptGrp_OmittedErrorTrack
                 clsRptFormSetting.gf_SaveDataSet()
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

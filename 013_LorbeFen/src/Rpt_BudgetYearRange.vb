@@ -13,8 +13,8 @@ Public Class Rpt_BudgetYearRange
 
 #Region "Form Closing"
     ''' <summary>
-    ''' Saves the settings only when "save upon closing" is ticked. Exceptions are swallowed so that
-    ''' a failed save never stops the form from closing.
+    ''' Saves the settings only when "save upon closing" is ticked. An exception is shown, and a
+    ''' failed save never stops the form from closing.
     ''' </summary>
     Private Sub Rpt_BudgetYearRange_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
@@ -23,6 +23,7 @@ Public Class Rpt_BudgetYearRange
                 Call FMergeBusiness.clsRptFormSetting.gf_SaveDataSet()
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

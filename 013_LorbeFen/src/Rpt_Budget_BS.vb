@@ -93,7 +93,7 @@ Public Class Rpt_Budget_BS
 
 
     ''' <summary>
-    ''' Settings are saved only when the save-on-close box is ticked. Any error is swallowed so it
+    ''' Settings are saved only when the save-on-close box is ticked. Any error is shown, and it
     ''' cannot stop the form from closing.
     ''' </summary>
     Private Sub Rpt_Budget_BS_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -105,7 +105,7 @@ Public Class Rpt_Budget_BS
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

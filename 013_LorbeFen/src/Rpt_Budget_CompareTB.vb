@@ -14,7 +14,7 @@ Public Class Rpt_Budget_CompareTB
 
 #Region "Method"
     ''' <summary>
-    ''' Any error while saving is swallowed so that closing is never blocked.
+    ''' Any error while saving is shown; closing is never blocked.
     ''' </summary>
     Private Sub Rpt_Budget_CompareTB_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
@@ -23,6 +23,7 @@ Public Class Rpt_Budget_CompareTB
                 clsRptFormSetting.gf_SaveDataSet()
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

@@ -12,14 +12,14 @@ Public Class Rpt_Budget_Graph
 #Region "Form Method"
     Public Overrides Sub Rpt_Budget_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
         Try
-            ' A failed save is ignored so the form still closes; selections are saved only when
+            ' A failed save is shown and the form still closes; selections are saved only when
             ' the save box is checked.
             If chkSaveUponClosing.Checked Then
                 gs_Save_Rpt_Budget_Graph(Me.Name, rdYearToPeriod, rdYearToQuarter, rdYearToDate, cboGroup, cboEntity, cboLevel, cboPlan, chkRemoveZero, chkShowDetail, chkIncludeOther, chkFavourable, dgReportList, cboAdjustmentGroup, chkActualEqualBudget)
                 gf_SaveDataSet()
             End If
         Catch ex As Exception
-            'do nothing
+            gclsError.gf_ErrorHandler(ex)
         End Try
         '<----- release memory space in Visual Basic------->	
         GC.Collect()
