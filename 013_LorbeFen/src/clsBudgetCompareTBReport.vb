@@ -202,7 +202,7 @@ Public Class clsBudgetCompareTBReport
 
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
