@@ -306,7 +306,7 @@ Public Class Trx_BatchCopy_Budget
                 'Audit Trail
                 strToFinancialPeriod = ""
                 strToFinancialYear = ""
-                Call clsExtended.gs_RetrieveFinancialYearNPeriod(Me.cboToPlan.Text("Fin_Period_Code"), strToFinancialYear, strToFinancialPeriod)
+                Call clsExtended.gs_RetrieveFinancialYearNPeriod(Me.cboToPeriod.Text("Fin_Period_Code"), strToFinancialYear, strToFinancialPeriod)
                 If clsExtended.gf_AuditTrialInsert("W_BudgetProcessTB", cboToPlan.Text, "", "", "", "", "", "", cboToEntity.Text, "", "", strToFinancialYear, strToFinancialPeriod, "", "Import", True, "") = False Then
                     Call gf_RollbackTrans()
                     gclsError.gf_ErrorHandler("TBImportFailed", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
