@@ -410,8 +410,8 @@ Public Class Trx_BatchImportTB_Budget
         End Try
     End Sub
     ''' <summary>
-    ''' The form closes only after a successful save. Exceptions are swallowed, so a failure leaves
-    ''' the form open.
+    ''' The form closes only after a successful save. An exception is shown, and the form stays
+    ''' open.
     ''' </summary>
     Private Sub tlbBsForm_SaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
         Try
@@ -425,7 +425,7 @@ Public Class Trx_BatchImportTB_Budget
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
@@ -455,7 +455,7 @@ Public Class Trx_BatchImportTB_Budget
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
