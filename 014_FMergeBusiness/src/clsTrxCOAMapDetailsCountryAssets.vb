@@ -164,15 +164,13 @@ Public Class clsTrxCOAMapDetailsCountryAssets
             Dim i As Integer
             Dim j As Integer
 
-            ' The map's account is rewritten before the lookup so the Fin_COA_Code filter below
-            ' matches this map. The write happens on every grid load and is outside any
-            ' transaction.
-            clsConnection.gf_ExecuteDataSet("UPDATE Trx_COAMap SET Fin_COA_Code='" & pf_SqlText(sFinCOACode) & "' WHERE Trx_COAMap.COAMap_Code = '" & pf_SqlText(sCOAMapCode) & "'")
+            ' The saved rows are matched by mapping code only, so they still show when another
+            ' account is chosen.
 
             sQuery = "SELECT Trx_COAMap_Details_Country_Assets.* " & _
             "FROM Trx_COAMap WITH (NOLOCK) INNER JOIN Trx_COAMap_Details_Country_Assets WITH (NOLOCK) ON " & _
             "     Trx_COAMap.COAMap_Code = Trx_COAMap_Details_Country_Assets.COAMap_Code WHERE GroupCode = '" & pf_SqlText(gCompanyCode) & "' AND EntityCode ='" & pf_SqlText(FinEntityCode) & "' AND " & _
-            "      Fin_COA_Code='" & pf_SqlText(sFinCOACode) & "' AND Trx_COAMap.COAMap_Code = '" & pf_SqlText(sCOAMapCode) & "'"
+            "      Trx_COAMap.COAMap_Code = '" & pf_SqlText(sCOAMapCode) & "'"
 
             ds = clsConnection.gf_ExecuteDataSet(sQuery)
 

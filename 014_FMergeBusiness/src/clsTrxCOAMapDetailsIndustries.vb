@@ -163,8 +163,8 @@ Public Class clsTrxCOAMapDetailsIndustries
     End Function
 
     ''' <summary>
-    ''' Ticks grid rows whose industry code is already saved for this map, scoped to gCompanyCode,
-    ''' the entity and the account. It must run after the Select and Inactive columns exist.
+    ''' Ticks grid rows whose industry code is already saved for this map, scoped to gCompanyCode
+    ''' and the entity. It must run after the Select and Inactive columns exist.
     ''' </summary>
     Private Sub pf_RetrieveDefaultBusinessSegment(ByRef sCOAMapCode As String, ByRef FinEntityCode As String, ByRef dgDetailEntry As DrateTix.FMerge_DataGridView, ByVal sFinCOACode As String)
         Dim dstDefault As DataSet
@@ -174,18 +174,15 @@ Public Class clsTrxCOAMapDetailsIndustries
 
         Try
 
-            ' The lookup below filters on Fin_COA_Code, so the map is first pointed at
-            ' sFinCOACode. Without this, a map whose account was just changed would match no saved
-            ' rows and show nothing ticked.
-            clsConnection.gf_ExecuteDataset("UPDATE Trx_COAMap SET Fin_COA_Code='" & Replace(sFinCOACode, "'", "''") & "' WHERE " _
-                                         & "Trx_COAMap.COAMap_Code = '" & Replace(sCOAMapCode, "'", "''") & "'")
+            ' The saved rows are matched by mapping code only, so they still show when another
+            ' account is chosen.
 
             strCmd = "SELECT Trx_COAMap_Details_Industries.* " & _
                         "FROM Trx_COAMap WITH (NOLOCK) " & _
                         "INNER JOIN Trx_COAMap_Details_Industries WITH (NOLOCK) ON " & _
                         "     Trx_COAMap.COAMap_Code = Trx_COAMap_Details_Industries.COAMap_Code " & _
                         "WHERE GroupCode = '" & Replace(gCompanyCode, "'", "''") & "' AND EntityCode ='" & Replace(FinEntityCode, "'", "''") & "' AND " & _
-                        "      Fin_COA_Code='" & Replace(sFinCOACode, "'", "''") & "' AND Trx_COAMap.COAMap_Code = '" & Replace(sCOAMapCode, "'", "''") & "'"
+                        "      Trx_COAMap.COAMap_Code = '" & Replace(sCOAMapCode, "'", "''") & "'"
 
 
             dstDefault = clsConnection.gf_ExecuteDataset(strCmd)
