@@ -60,9 +60,9 @@ Public Class clsTrxCOAImportBudgetTBCountryCustomer
                 Next
             End With
 
-            ' sDebit and sCredit are strings converted implicitly. A non-numeric value throws and
+            ' sDebit and sCredit are strings converted to Decimal. A non-numeric value throws and
             ' goes to the handler.
-            If ((TotDebit - TotCredit) <> sDebit - sCredit) Then
+            If ((TotDebit - TotCredit) <> CDec(sDebit) - CDec(sCredit)) Then
                 gclsError.gf_ErrorHandler("InvalidDebitAmount", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
                 gf_Validate = False
             Else

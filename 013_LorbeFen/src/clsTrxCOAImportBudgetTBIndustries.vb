@@ -67,9 +67,9 @@ Public Class clsTrxCOAImportBudgetTBIndustries
                     ContainerFDebit += .Rows(i).Cells("Forex Debit").Value
                     ContainerFCredit += .Rows(i).Cells("Forex Credit").Value
                 Next
-                ' sDebit and sCredit are strings turned into numbers here by implicit conversion.
+                ' sDebit and sCredit are strings turned into Decimal here.
                 ' A non-numeric value throws, and the exception goes to the Catch handler.
-                If (ContainerDebit - ContainerCredit) <> (sDebit - sCredit) Then
+                If (ContainerDebit - ContainerCredit) <> (CDec(sDebit) - CDec(sCredit)) Then
                     gclsError.gf_ErrorHandler("InvalidDebitAmount", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     gf_Validate = False
                     Exit Function

@@ -52,7 +52,7 @@ Public Class clsTrxCOAImportTBIndustries
             End With
             ' Only the net difference is compared, not each side. Debit 600/Credit 100 would also
             ' match a net of 500.
-            If dDebit - dCredit <> sDebit - sCredit Then
+            If dDebit - dCredit <> CDec(sDebit) - CDec(sCredit) Then
                 gf_Validate = False
                 gclsError.gf_ErrorHandler("InvalidDebitAmount", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
             End If

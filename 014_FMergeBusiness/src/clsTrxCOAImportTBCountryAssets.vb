@@ -74,8 +74,8 @@ Public Class clsTrxCOAImportTBCountryAssets
 
             ' The grid's net (debit − credit) must exactly equal the stored net, with no
             ' tolerance. Example: a grid of 1,000 / 400 nets 600, so stored totals of 900 / 300
-            ' pass. The string arguments are converted to numbers implicitly.
-            If (dblTotalDebit - dblTotalCredit) <> sDebit - sCredit Then
+            ' pass. The string arguments are converted to Decimal.
+            If (dblTotalDebit - dblTotalCredit) <> CDec(sDebit) - CDec(sCredit) Then
                 gclsError.gf_ErrorHandler("InvalidDebitAmount", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
                 gf_Validate = False
                 Exit Function

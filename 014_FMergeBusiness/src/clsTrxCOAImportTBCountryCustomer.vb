@@ -65,7 +65,7 @@ Public Class clsTrxCOAImportTBCountryCustomer
             ' Only the net of debit minus credit is compared, not each side. For example, grid
             ' Debit 100 + 50 and Credit 30 give net 120, which passes against a balance of 200
             ' debit and 80 credit. Forex totals take no part in this check.
-            If (dDebit - dCredit) <> (CDbl(sDebit) - CDbl(sCredit)) Then
+            If (dDebit - dCredit) <> (CDec(sDebit) - CDec(sCredit)) Then
                 gclsError.gf_ErrorHandler("InvalidDebitAmount", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                 gf_Validate = False
             Else
