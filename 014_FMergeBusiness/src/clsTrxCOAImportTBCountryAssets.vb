@@ -83,6 +83,7 @@ Public Class clsTrxCOAImportTBCountryAssets
 
             gf_Validate = gf_Validate
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function

@@ -73,6 +73,7 @@ Public Class clsTrxCOAImportTBCountryCustomer
             End If
 
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function

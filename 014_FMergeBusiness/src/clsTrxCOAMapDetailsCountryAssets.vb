@@ -69,6 +69,7 @@ Public Class clsTrxCOAMapDetailsCountryAssets
 
             Exit Function
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function

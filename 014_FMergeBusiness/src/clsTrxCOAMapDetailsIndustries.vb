@@ -73,6 +73,7 @@ Public Class clsTrxCOAMapDetailsIndustries
 
             Return gf_Validate
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
 
