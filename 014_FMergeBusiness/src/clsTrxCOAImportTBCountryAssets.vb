@@ -275,7 +275,7 @@ Public Class clsTrxCOAImportTBCountryAssets
 
     Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
-            Call SaveSummaryRecord(sImportCode, dgvDetails)
+            gf_SaveRecord = SaveSummaryRecord(sImportCode, dgvDetails)
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
         End Try

@@ -309,7 +309,7 @@ Public Class clsTrxCOAImportTBCountryCustomer
 
     Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
-            SaveSummaryRecord(sImportCode, dgvDetails)
+            gf_SaveRecord = SaveSummaryRecord(sImportCode, dgvDetails)
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try

@@ -151,7 +151,7 @@ Public Class clsTrxCOAMapDetailsCountryAssets
             ' into those cells.
             pf_RetrieveDefaultLocationAssetsSegment(sCOAMapCode, subEntityCode, dgvCountry, sFinCOACode)
 
-            Return False
+            Return True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -277,6 +277,7 @@ Public Class clsTrxCOAMapDetailsCountryAssets
             Next
 
             clsConnection.gf_CommitTrans()
+            gf_SaveRecord = True
 
         Catch ex As Exception
             ' Any failure after the transaction has started undoes the whole save, including the

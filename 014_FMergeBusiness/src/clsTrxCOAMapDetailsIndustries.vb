@@ -157,6 +157,7 @@ Public Class clsTrxCOAMapDetailsIndustries
 
             'retrieve Default if any
             pf_RetrieveDefaultBusinessSegment(sCOAMapCode, subEntityCode, dgvIndustry, sFinCOACode)
+            gf_RetrieveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -315,6 +316,7 @@ Public Class clsTrxCOAMapDetailsIndustries
 
             'commit transaction
             clsConnection.gf_CommitTrans()
+            gf_SaveRecord = True
 
         Catch ex As Exception
             clsConnection.gf_RollbackTrans()
