@@ -260,10 +260,9 @@ Public Class clsTrxCOAImportTBCountryAssets
             ' returns no rows.
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSQL, prmImportCode, prmType, prmTDebit, prmTCredit, prmRate, prmForexDebit, prmForexCredit)
 
-            sDebit = prmTDebit.Value
-            sCredit = prmTCredit.Value
-            ' Rate and forex totals pass through IsDBNumberNull. Debit and credit are copied as
-            ' they come.
+            ' Every total passes through IsDBNumberNull, so a null total reads as 0.
+            sDebit = clsExtended.IsDBNumberNull(prmTDebit.Value)
+            sCredit = clsExtended.IsDBNumberNull(prmTCredit.Value)
             sRate = clsExtended.IsDBNumberNull(prmRate.Value)
             sForexDebit = clsExtended.IsDBNumberNull(prmForexDebit.Value)
             sForexCredit = clsExtended.IsDBNumberNull(prmForexCredit.Value)

@@ -292,10 +292,9 @@ Public Class clsTrxCOAImportTBCountryCustomer
 
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSQL, pcmdAddParameter, pcmdAddParameter7, pcmdAddParameter2, pcmdAddParameter3, pcmdAddParameter4, pcmdAddParameter5, pcmdAddParameter6)
 
-            ' Debit and credit are copied straight from the output values. Rate and forex amounts
-            ' go through IsDBNumberNull before being assigned.
-            sDebit = pcmdAddParameter2.Value
-            sCredit = pcmdAddParameter3.Value
+            ' Every output value goes through IsDBNumberNull, so a null total reads as 0.
+            sDebit = clsExtended.IsDBNumberNull(pcmdAddParameter2.Value)
+            sCredit = clsExtended.IsDBNumberNull(pcmdAddParameter3.Value)
 
             sRate = clsExtended.IsDBNumberNull(pcmdAddParameter4.Value)
             sForexDebit = clsExtended.IsDBNumberNull(pcmdAddParameter5.Value)
