@@ -110,6 +110,7 @@ Public Class Trx_COAImport_TB
                 If pclsWProcessOBTB.gf_CheckUnClassifiedUnallocated("BusinessSegment", dgvImportedTB.CurrentRow.Cells("COA_Code").Value) = False Then
                     Dim pfrmIndus As New Trx_COAImport_TB_Industries(pstrUniqueID, pstrEntity_Main_Code, pstrAmount, pstrBalance_Side, pstrAccount_Sub_Code, pstrAccount_Sub_Sub_Code, pstrTransaction_Currency_Code, pdecOpeningDebit, pdecOpeningCredit, pdecClosingDebit, pdecClosingCredit, pstrCOA_Code, cboPeriod.Text("Fin_Period_Code"))
                     pfrmIndus.ShowDialog()
+                    pfrmIndus.Dispose()
                 Else
                     pclsError.gf_ErrorHandler(pstrErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Warning, True)
                 End If
@@ -117,6 +118,7 @@ Public Class Trx_COAImport_TB
                 If pclsWProcessOBTB.gf_CheckUnClassifiedUnallocated("CustomerLocation", dgvImportedTB.CurrentRow.Cells("COA_Code").Value) = False Then
                     Dim pfrmCountryCus As New Trx_COAImport_TB_Country_Customer(pstrUniqueID, pstrEntity_Main_Code, pstrAmount, pstrBalance_Side, pstrAccount_Sub_Code, pstrAccount_Sub_Sub_Code, pstrTransaction_Currency_Code, pdecOpeningDebit, pdecOpeningCredit, pdecClosingDebit, pdecClosingCredit, pstrCOA_Code, cboPeriod.Text("Fin_Period_Code"))
                     pfrmCountryCus.ShowDialog()
+                    pfrmCountryCus.Dispose()
                 Else
                     pclsError.gf_ErrorHandler(pstrErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Warning, True)
                 End If
@@ -124,6 +126,7 @@ Public Class Trx_COAImport_TB
                 If pclsWProcessOBTB.gf_CheckUnClassifiedUnallocated("CustomerAssets", dgvImportedTB.CurrentRow.Cells("COA_Code").Value) = False Then
                     Dim pfrmCountryAsset As New Trx_COAImport_TB_Country_Assets(pstrUniqueID, pstrEntity_Main_Code, pstrAmount, pstrBalance_Side, pstrAccount_Sub_Code, pstrAccount_Sub_Sub_Code, pstrTransaction_Currency_Code, pdecOpeningDebit, pdecOpeningCredit, pdecClosingDebit, pdecClosingCredit, pstrCOA_Code, cboPeriod.Text("Fin_Period_Code"))
                     pfrmCountryAsset.ShowDialog()
+                    pfrmCountryAsset.Dispose()
                 Else
                     pclsError.gf_ErrorHandler(pstrErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Warning, True)
                 End If

@@ -168,6 +168,7 @@ Public Class Trx_COAMap
 
                         frmCOADetails_Industries = New Trx_COAMap_Details_Industries(sFinCOAMain, sFinEntityMain, Me.dgvMapResult.CurrentRow.Cells(4).Tag, cboEntity.Text.Trim(), Me.dgvMapResult.CurrentRow.Cells(1).Value)
                         frmCOADetails_Industries.ShowDialog()
+                        frmCOADetails_Industries.Dispose()
                     End If
                 Else
                     pclsError.gf_ErrorHandler(sErrorMessage, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
@@ -177,6 +178,7 @@ Public Class Trx_COAMap
                     If VerifyLevelFourCOA() = True Then
                         frmCOADetails_CountryCust = New Trx_COAMap_Details_Country_Customer(sFinCOAMain, sFinEntityMain, Me.dgvMapResult.CurrentRow.Cells(4).Tag, cboEntity.Text.Trim(), Me.dgvMapResult.CurrentRow.Cells(1).Value)
                         frmCOADetails_CountryCust.ShowDialog()
+                        frmCOADetails_CountryCust.Dispose()
                     End If
                 Else
                     pclsError.gf_ErrorHandler(sErrorMessage, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
@@ -187,6 +189,7 @@ Public Class Trx_COAMap
 
                         frmCOADetails_CountryAssets = New Trx_COAMap_Details_Country_Assets(sFinCOAMain, sFinEntityMain, Me.dgvMapResult.CurrentRow.Cells(4).Tag, cboEntity.Text.Trim(), Me.dgvMapResult.CurrentRow.Cells(1).Value)
                         frmCOADetails_CountryAssets.ShowDialog()
+                        frmCOADetails_CountryAssets.Dispose()
                     End If
                 Else
                     pclsError.gf_ErrorHandler(sErrorMessage, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
