@@ -622,6 +622,7 @@ Public Class Trx_BatchImportMapping
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
 
@@ -649,6 +650,7 @@ Public Class Trx_BatchImportMapping
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
 

@@ -509,6 +509,7 @@ Public Class Trx_BatchImportTB
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -532,6 +533,7 @@ Public Class Trx_BatchImportTB
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub

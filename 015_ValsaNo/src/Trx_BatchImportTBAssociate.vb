@@ -379,7 +379,7 @@ Public Class Trx_BatchImportTBAssociate
     End Sub
 
     ''' <summary>
-    ''' Exceptions are swallowed, so a failed save leaves the form open with its data.
+    ''' An exception is shown, and a failed save leaves the form open with its data.
     ''' </summary>
     Private Sub tlbBsForm_SaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
         Try
@@ -394,6 +394,7 @@ Public Class Trx_BatchImportTBAssociate
             End With
 
         Catch e1 As Exception
+            gclsError.gf_ErrorHandler(e1)
         Finally
 
         End Try
@@ -429,6 +430,7 @@ Public Class Trx_BatchImportTBAssociate
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
