@@ -28,4 +28,25 @@ Public Class COAImportTBBudgetTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The asset country share of a budget account is checked against the period amount: a share of
+    ''' 0.10 passes against 0.30 less 0.20, and a share whose amount was cleared is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub CountryAssets_ShareChecksTwoDecimalNetAndRefusesClearedAmount()
+        Using New MessageBoxCloser
+            Dim pcls As New LorbeFen.clsTrxCOAImportBudgetTBCountryAssets
+            Dim grid As New DrateTix.FMerge_DataGridViewEntry
+            grid.AllowUserToAddRows = False
+            For Each sName As String In New String() {"Debit", "Credit", "Forex Debit", "Forex Credit"}
+                grid.Columns.Add(sName, sName)
+            Next
+            grid.Rows.Add(0.1, 0, 0, 0)
+            Assert.True(pcls.gf_Validate("1000", "Sales", grid, "0.3", "0.2", "0", "0"))
+
+            grid.Rows(0).Cells("Debit").Value = ""
+            Assert.False(pcls.gf_Validate("1000", "Sales", grid, "0.3", "0.2", "0", "0"))
+        End Using
+    End Sub
+
 End Class
