@@ -49,8 +49,7 @@ Partial Public Class clsImport
             If drSubCat.Length = 0 Then Return 0
             Return pf_SubCat(clsExtended.IsDBStrNull(drSubCat(0)("SubCategoryCode")), clsExtended.IsDBStrNull(drSubCat(0)("Description")))
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex)
-            Return 0
+            Throw
         End Try
     End Function
 
