@@ -159,10 +159,13 @@ Partial Public Class clsImportGroup
         Try
             If sPassStatus = True Then
                 If Me.Decrypt(sImportLocation, sPassword) = True Then
-                    Using fsRead As FileStream = New FileStream(sImportLocation, FileMode.Open)
-                        lDataset.ReadXml(XmlReader.Create(fsRead, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing}))
-                    End Using
-                    Me.Encrypt(sImportLocation, sPassword)
+                    Try
+                        Using fsRead As FileStream = New FileStream(sImportLocation, FileMode.Open)
+                            lDataset.ReadXml(XmlReader.Create(fsRead, New XmlReaderSettings With {.DtdProcessing = DtdProcessing.Prohibit, .XmlResolver = Nothing}))
+                        End Using
+                    Finally
+                        Me.Encrypt(sImportLocation, sPassword)
+                    End Try
                 End If
             Else
                 Using fsRead As FileStream = New FileStream(sImportLocation, FileMode.Open)

@@ -117,18 +117,27 @@ Partial Public Class clsUFormatImportXML
             If sPassStatus Then 'Has password
                 'decrypt file 
                 If Decrypt(sImportLocation, sPassword) Then
-                    xmlFS = New System.IO.FileStream(sImportLocation, IO.FileMode.Open)
-                    'read file 
-                    lDataset.ReadXml(xmlFS)
-                    xmlFS.Close()
-                    'encrypt 
-                    Encrypt(sImportLocation, sPassword)
+                    Try
+                        xmlFS = New System.IO.FileStream(sImportLocation, IO.FileMode.Open)
+                        Try
+                            'read file 
+                            lDataset.ReadXml(xmlFS)
+                        Finally
+                            xmlFS.Close()
+                        End Try
+                    Finally
+                        'encrypt 
+                        Encrypt(sImportLocation, sPassword)
+                    End Try
                 End If
             Else
                 xmlFS = New System.IO.FileStream(sImportLocation, IO.FileMode.Open)
-                'read file 
-                lDataset.ReadXml(xmlFS)
-                xmlFS.Close()
+                Try
+                    'read file 
+                    lDataset.ReadXml(xmlFS)
+                Finally
+                    xmlFS.Close()
+                End Try
             End If
 
             If lDataset.Tables.Count > 0 Then
@@ -152,9 +161,12 @@ Partial Public Class clsUFormatImportXML
         Dim blnResult As Boolean = True
         Try
             xmlFS = New System.IO.FileStream(sImportLocation, IO.FileMode.Open)
-            'read file 
-            lDataset.ReadXml(xmlFS)
-            xmlFS.Close()
+            Try
+                'read file 
+                lDataset.ReadXml(xmlFS)
+            Finally
+                xmlFS.Close()
+            End Try
 
         Catch Exc As Exception
             blnResult = False
