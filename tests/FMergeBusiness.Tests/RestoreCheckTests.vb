@@ -38,4 +38,31 @@ Public Class RestoreCheckTests
         Assert.False(pclsImport.gf_Validate())
     End Sub
 
+    <Fact>
+    Public Sub CompanyCheckThatCannotReachTheDatabaseStopsTheRestore()
+        Dim sFolder As String = Path.Combine(Path.GetTempPath(), "FMergeRestoreTests_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sFolder)
+        Dim dsBackup As New DataSet
+        dsBackup.Tables.Add("M_GroupProfile").Columns.Add("GroupCode", GetType(Integer))
+        dsBackup.Tables("M_GroupProfile").Rows.Add(7)
+        Dim txtImportLocation As New DrateTix.FMerge_TextBox
+        txtImportLocation.Text = clsExport.gf_WriteBackupFile(dsBackup, Path.Combine(sFolder, "FinBackUp-7.xml"), False)
+        Dim closer As New Timer With {.Interval = 100}
+        AddHandler closer.Tick, Sub()
+                                    For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                        If frm.GetType.Name = "MessageBoxForm" Then frm.Close()
+                                    Next
+                                End Sub
+        closer.Start()
+        Dim blnError As Boolean
+
+        ' No database here: the company lookup fails, and the restore screen must not go on to
+        ' import the file as a company that does not exist yet.
+        Dim blnExists As Boolean = New clsImport().checkCompanyExist(txtImportLocation, New DrateTix.FMerge_TextBox, New CheckBox, blnError)
+        closer.Dispose()
+
+        Assert.False(blnExists)
+        Assert.True(blnError)
+    End Sub
+
 End Class
