@@ -59,9 +59,9 @@ Partial Public Class clsJournalEntry
                            "WHERE GroupCode = '" & gCompanyCode & "' AND " & _
                            "      Fin_Period_Code = (SELECT Fin_Period_Code FROM M_Period WITH (NOLOCK) " & _
                            "                         WHERE GroupCode = '" & gCompanyCode & "' AND " & _
-                           "                               CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "') >= " & _
+                           "                               CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') >= " & _
                            "                               CONVERT(DATETIME, CONVERT(CHAR(25), StartDate, 106)) AND " & _
-                           "                               CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "') <= " & _
+                           "                               CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') <= " & _
                            "                               CONVERT(DATETIME, CONVERT(CHAR(25), EndDate, 106))) ORDER BY EndDate"
                 dsResult.Dispose()
                 dsResult = clsConnection.gf_ExecuteDataset(sSQLStmt)
@@ -80,9 +80,9 @@ Partial Public Class clsJournalEntry
                            "WHERE GroupCode = '" & gCompanyCode & "' AND " & _
                            "      Fin_Period_Code = (SELECT Fin_Period_Code FROM M_Period WITH (NOLOCK) " & _
                            "                         WHERE GroupCode = '" & gCompanyCode & "' AND " & _
-                           "                               CONVERT(DATETIME, '" & Format(dtNextDate.Value, "dd MMM yyyy") & "') >= " & _
+                           "                               CONVERT(DATETIME, '" & dtNextDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') >= " & _
                            "                               CONVERT(DATETIME, CONVERT(CHAR(25), StartDate, 106)) AND " & _
-                           "                               CONVERT(DATETIME, '" & Format(dtNextDate.Value, "dd MMM yyyy") & "') <= " & _
+                           "                               CONVERT(DATETIME, '" & dtNextDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') <= " & _
                            "                               CONVERT(DATETIME, CONVERT(CHAR(25), EndDate, 106))) ORDER BY EndDate"
                 dsResult.Dispose()
                 dsResult = clsConnection.gf_ExecuteDataset(sSQLStmt)

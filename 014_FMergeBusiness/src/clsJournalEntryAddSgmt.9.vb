@@ -489,9 +489,9 @@ Partial Public Class clsJournalEntryAddSgmt
                         "      Fin_Period_Code > (SELECT Fin_Period_Code FROM M_Period WITH (NOLOCK) " & _
                         "                         WHERE GroupCode = '" & gCompanyCode & "' AND " & _
                         "                               CONVERT(DATETIME, CONVERT(CHAR(15), StartDate, 101)) <= " & _
-                        "                               CONVERT(DATETIME, CONVERT(CHAR(15), '" & Format(dtDate.Value, "dd MMM yyyy") & "', 101)) AND " & _
+                        "                               CONVERT(DATETIME, CONVERT(CHAR(15), '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "', 101)) AND " & _
                         "                               CONVERT(DATETIME, CONVERT(CHAR(15), EndDate, 101)) >= " & _
-                        "                               CONVERT(DATETIME, CONVERT(CHAR(15), '" & Format(dtDate.Value, "dd MMM yyyy") & "', 101))) AND " & _
+                        "                               CONVERT(DATETIME, CONVERT(CHAR(15), '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "', 101))) AND " & _
                         "     Fin_Year_Code = (SELECT Fin_Year_Code FROM M_Year WITH (NOLOCK) " & _
                         "                      WHERE GroupCode = '" & gCompanyCode & "' AND " & _
                         "                            FiscalYear = '" & gCurrentYear & "') "
@@ -508,9 +508,9 @@ Partial Public Class clsJournalEntryAddSgmt
                 sQuery = sQuery & "AND Fin_Quater_Code > (SELECT Fin_Quater_Code FROM M_Period WITH (NOLOCK) " & _
                                   "                       WHERE GroupCode = '" & gCompanyCode & "' AND " & _
                                   "							    CONVERT(DATETIME, CONVERT(CHAR(15), StartDate, 101)) <= " & _
-                                  "				                CONVERT(DATETIME, CONVERT(CHAR(15), '" & Format(dtDate.Value, "dd MMM yyyy") & "', 101)) AND " & _
+                                  "				                CONVERT(DATETIME, CONVERT(CHAR(15), '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "', 101)) AND " & _
                                   "			                    CONVERT(DATETIME, CONVERT(CHAR(15), EndDate, 101)) >= " & _
-                                  "                             CONVERT(DATETIME, CONVERT(CHAR(15), '" & Format(dtDate.Value, "dd MMM yyyy") & "', 101))) " & _
+                                  "                             CONVERT(DATETIME, CONVERT(CHAR(15), '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "', 101))) " & _
                                   "ORDER BY Fin_Quater_Code, StartDate Desc"
             End If
 

@@ -835,7 +835,7 @@ Public Class clsTrxEntity
                 ' Totals the shares issued on or before the transaction date. ISNULL makes the sum
                 ' 0 when the entity has no issue rows.
                 sSQLCmd = "SELECT ISNULL(SUM(TotalShareIssued),0) as TotalShareIssued " _
-                            & "FROM M_Entity_TotalShareIssued WITH (NOLOCK) WHERE TrxDate <='" & Format(dtpTrxDate.Value, "dd MMM yyyy") & "'" & _
+                            & "FROM M_Entity_TotalShareIssued WITH (NOLOCK) WHERE TrxDate <='" & dtpTrxDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'" & _
                             " AND Fin_Entity_Main_Code='" & lf_SqlQuote(sEntityHistoryCode) & "' "
                 dsData = clsConnection.gf_ExecuteDataset(sSQLCmd)
             ElseIf sType = "Check" Then
@@ -847,13 +847,13 @@ Public Class clsTrxEntity
                         & " AND CONVERT(CHAR(10), TrxDate, 101) <= (SELECT ISNULL(MAX(TrxDate),DATEADD(year,99,getdate())) " _
                         & " FROM Trx_Entity_History WITH (NOLOCK) " _
                         & " WHERE Fin_Entity_Main_Code='" & lf_SqlQuote(sEntityHistoryCode) & "'" _
-                        & " AND (CONVERT(CHAR(10), TrxDate, 101) >=  '" & Format(dtpTrxDate.Value, "dd MMM yyyy") & "')" _
+                        & " AND (CONVERT(CHAR(10), TrxDate, 101) >=  '" & dtpTrxDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "')" _
                         & " AND (CONVERT(CHAR(10), EndDate, 101) <=" _
                         & " (SELECT " _
                         & " MAX(ISNULL(EndDate, DATEADD(year,99,getdate()))) " _
                         & " FROM Trx_Entity_History WITH (NOLOCK)" _
                         & " WHERE Fin_Entity_Main_Code='" & lf_SqlQuote(sEntityHistoryCode) & "'" _
-                        & " AND (CONVERT(CHAR(10), TrxDate, 101) <='" & Format(dtpTrxDate.Value, "dd MMM yyyy") & "'))))"
+                        & " AND (CONVERT(CHAR(10), TrxDate, 101) <='" & dtpTrxDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'))))"
                 dsData = clsConnection.gf_ExecuteDataset(sSQLCmd)
             End If
 

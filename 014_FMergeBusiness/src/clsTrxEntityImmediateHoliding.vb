@@ -606,7 +606,7 @@ Public Class clsTrxEntityImmediateHoliding
             If sEntityHistoryCode = 0 Then Exit Function
             Dim EndDate As New DateTimePicker
             EndDate.Value = DateAdd("d", -1, dtpTrxDate.Value)
-            sSQLBuff = "UPDATE Trx_Entity_History SET EndDate='" & Format(EndDate.Value, "dd MMM yyyy") & " " & Date.Now.ToString("HH:mm:ss") & "' WHERE EntityHistoryCode='" & sEntityHistoryCode & "'"
+            sSQLBuff = "UPDATE Trx_Entity_History SET EndDate='" & EndDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & " " & Date.Now.ToString("HH:mm:ss") & "' WHERE EntityHistoryCode='" & sEntityHistoryCode & "'"
             dsData.Dispose()
             dsData = clsConnection.gf_ExecuteDataset(sSQLBuff)
         ElseIf stype = "Delete" Then
@@ -629,7 +629,7 @@ Public Class clsTrxEntityImmediateHoliding
             Dim EndDate As New DateTimePicker
             EndDate.Value = DateAdd("d", -1, dtpTrxDate.Value)
             dsData.Dispose()
-            dsData = clsConnection.gf_ExecuteDataset("UPDATE Trx_Entity_History SET EndDate='" & Format(EndDate.Value, "dd/MMM/yyyy") & " " & Format(Date.Now, "HH:mm:ss") & "' WHERE EntityHistoryCode='" & OldModeEntityCode & "'")
+            dsData = clsConnection.gf_ExecuteDataset("UPDATE Trx_Entity_History SET EndDate='" & EndDate.Value.ToString("dd/MMM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " " & Format(Date.Now, "HH:mm:ss") & "' WHERE EntityHistoryCode='" & OldModeEntityCode & "'")
         End If
     End Function
 

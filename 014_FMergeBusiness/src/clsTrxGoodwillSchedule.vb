@@ -262,8 +262,8 @@ Public Class clsTrxGoodwillSchedule : Inherits clsData
             ' Finds the fiscal year of this group that contains the entry date. The month is
             ' sent as a name, so day and month order cannot be mixed up.
             dsValidate = clsConnection.gf_ExecuteDataset("SELECT YearLock FROM M_Year WITH (NOLOCK)" _
-                                 & " WHERE GroupCode='" & gCompanyCode & "' And '" & Format(dtpDate.Value, "dd/MMM/yyyy") & "' <= EndDate And '" _
-                                 & Format(dtpDate.Value, "dd/MMM/yyyy") & "' >= StartDate")
+                                 & " WHERE GroupCode='" & gCompanyCode & "' And '" & dtpDate.Value.ToString("dd/MMM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' <= EndDate And '" _
+                                 & dtpDate.Value.ToString("dd/MMM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' >= StartDate")
 
             'Check is YearLock And Valid Date Before Save
             If dsValidate.Tables(0).Rows.Count > 0 Then

@@ -263,7 +263,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                     ' Only journals of type 'J' dated on or before the schedule date can be
                     ' picked.
                     strSQLCriteria = "WHERE GroupCode = '" & Replace(gCompanyCode, "'", "''") & "' AND JournalType = 'J' AND       " & _
-                                      "JournalDate <= '" & Format(dtDate.Value, "dd MMM yyyy") & "' ORDER BY JournalNo "
+                                      "JournalDate <= '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' ORDER BY JournalNo "
                     strField = "JournalNo"
                     Call dgTB.AddLookupData(CStr(dgTB.Columns(iClickColumn).Tag), clsConnection.strConnection, strSQL, strSQLCriteria, strField, "", "ObreRix", "Trx_JournalEntry", True)
                 Case 2, 3 'Code, Account

@@ -724,7 +724,7 @@ Public Class clsWAcquisitionGoodwill
                     "WHERE GroupCode = '" & Replace(gCompanyCode, "'", "''") & "' AND " & _
                     "      ISNULL(EntityCode , 0) = ISNULL('" & Replace(cboEntity.Text("Fin_Entity_Main_Code"), "'", "''") & "', 0) AND " & _
                     "      ISNULL(SubGroupCode, 0) = 0 AND " & _
-                    "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "'), 106) AND " & _
+                    "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'), 106) AND " & _
                     "      PreAcqType='" & Replace(sImportType, "'", "''") & "' AND Fin_Period_Code= " & gf_Period(dtDate.Value)
 
             dsTemp = clsConnection.gf_ExecuteDataset(sSQL)

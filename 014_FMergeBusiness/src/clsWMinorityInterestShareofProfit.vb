@@ -779,7 +779,7 @@ Public Class clsWMinorityInterestShareofProfit
                                   "WHERE GroupCode='" & gCompanyCode & "' AND " & _
                                   "SubGroupCode = '" & cboGroup.Text("Fin_Entity_Main_Code") & "' AND " & _
                                   "           CONVERT(CHAR(25), JournalDate, 106)=  " & _
-                                  "        CONVERT(CHAR(25), CONVERT(DATETIME, '" & Format(dtpDate.Value, "dd MMM yyyy") & "'), 106) AND " & _
+                                  "        CONVERT(CHAR(25), CONVERT(DATETIME, '" & dtpDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'), 106) AND " & _
                                   "           AggregateEntityCode = '" & cboEntity.Text("Fin_Entity_Main_Code") & "' AND AggregateCode = '" & sAggregateCode1 & "'"
                 Case Else
                     strSQLStmt = "SELECT Fin_JournalCode " & _
@@ -787,7 +787,7 @@ Public Class clsWMinorityInterestShareofProfit
                       "WHERE GroupCode='" & gCompanyCode & "' AND " & _
                       "SubGroupCode = '" & cboGroup.Text("Fin_Entity_Main_Code") & "' AND " & _
                       "           CONVERT(CHAR(25), JournalDate, 106)=  " & _
-                      "        CONVERT(CHAR(25), CONVERT(DATETIME, '" & Format(dtpDate.Value, "dd MMM yyyy") & "'), 106) AND " & _
+                      "        CONVERT(CHAR(25), CONVERT(DATETIME, '" & dtpDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'), 106) AND " & _
                       "           AggregateGroupCode = '" & cboEntity.Text("Fin_Entity_Main_Code") & "' AND AggregateCode = '" & sAggregateCode1 & "'"
             End Select
             dsP = gf_ExecuteDataset(strSQLStmt)

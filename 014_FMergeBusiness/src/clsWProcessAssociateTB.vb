@@ -849,7 +849,7 @@ Public Class clsWProcessAssociateTB
                             "      ISNULL(B.SubGroupCode, 0) = '0' AND A.GroupCode = '" & pf_SqlText(gCompanyCode) & "' AND " & _
                             "      C.GroupCode = '" & pf_SqlText(gCompanyCode) & "' AND " & _
                             "      ISNULL(C.EntityCode , 0) = ISNULL('" & pf_SqlText(sEntityCode) & "', 0) AND " & _
-                            "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "'), 106) AND " & _
+                            "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'), 106) AND " & _
                             "      AssociateType='" & pf_SqlText(sImportType) & "' AND Fin_Period_Code=" & clsExtended.gf_Period(dtDate.Value) & _
                             " GROUP BY A.Fin_COA_Code, COA_Code, A.Description, ISNULL(Forex_Rate,0), C.AccSource ORDER BY COA_Code"
 
@@ -867,7 +867,7 @@ Public Class clsWProcessAssociateTB
                             "      ISNULL(B.SubGroupCode, 0) = '0' AND A.GroupCode = '" & pf_SqlText(gCompanyCode) & "' AND " & _
                             "      C.GroupCode = '" & pf_SqlText(gCompanyCode) & "' AND " & _
                             "      ISNULL(C.EntityCode , 0) = ISNULL('" & pf_SqlText(sEntityCode) & "', 0) AND " & _
-                            "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "'), 106) AND " & _
+                            "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'), 106) AND " & _
                             "      AssociateType='" & pf_SqlText(sImportType) & "' AND Fin_Period_Code=" & clsExtended.gf_Period(dtDate.Value) & _
                             " AND       D.InvestingCOmpanyCode='" & pf_SqlText(cboEntityInvestInfo.Text("InvestingCompanyCode")) & "'" & _
                             " GROUP BY A.Fin_COA_Code, COA_Code, A.Description, ISNULL(Forex_Rate,0), C.AccSource ORDER BY COA_Code"
@@ -1034,7 +1034,7 @@ Public Class clsWProcessAssociateTB
             ' carry an effect account code. Dates compare by day only.
             sQuery = "SELECT * FROM Trx_Associate_TBImport WITH (NOLOCK) WHERE GroupCode = '" & pf_SqlText(gCompanyCode) & "' AND " & _
                         "      ISNULL(EntityCode, 0) = ISNULL('" & pf_SqlText(cboEntity.Text("Fin_Entity_Main_Code")) & "', 0) AND " & _
-                        "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "'), 106) AND " & _
+                        "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'), 106) AND " & _
                         "      AssociateType='" & pf_SqlText(sImportType) & "' AND Fin_Period_Code='" & clsExtended.gf_Period(dtDate.Value) & "' AND " & _
                         "      (Forex_Debit <> 0 OR Forex_Credit <> 0)"
 
@@ -1057,7 +1057,7 @@ Public Class clsWProcessAssociateTB
 
             sQuery = "SELECT * FROM Trx_Associate_TBImport WITH (NOLOCK) WHERE GroupCode = '" & pf_SqlText(gCompanyCode) & "' AND " & _
                         "      ISNULL(EntityCode, 0) = ISNULL('" & pf_SqlText(cboEntity.Text("Fin_Entity_Main_Code")) & "', 0) AND " & _
-                        "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "'), 106) AND " & _
+                        "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'), 106) AND " & _
                         "      AssociateType='" & pf_SqlText(sImportType) & "' AND Fin_Period_Code='" & clsExtended.gf_Period(dtDate.Value) & "' AND " & _
                         "      ISNULL(Fin_Effect_COA_Code,0) <> 0 AND (Forex_Debit <> 0 OR Forex_Credit <> 0)"
 
@@ -1090,7 +1090,7 @@ Public Class clsWProcessAssociateTB
                             "INNER JOIN Trx_Associate_TBImport C WITH (NOLOCK) ON A.Fin_COA_Code = C.Fin_Effect_COA_Code " & _
                             "WHERE A.GroupCode = '" & pf_SqlText(gCompanyCode) & "' AND " & _
                             "      ISNULL(C.EntityCode , 0) = ISNULL('" & pf_SqlText(cboEntity.Text("Fin_Entity_Main_Code")) & "', 0) AND " & _
-                            "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "'), 106) AND " & _
+                            "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'), 106) AND " & _
                             "      AssociateType='" & pf_SqlText(sImportType) & "' AND Fin_Period_Code='" & clsExtended.gf_Period(dtDate.Value) & "' AND " & _
                             "      (Forex_Debit <> 0 OR Forex_Credit <> 0) "
             Else
@@ -1105,7 +1105,7 @@ Public Class clsWProcessAssociateTB
                                             "      ISNULL(B.SubGroupCode, 0) = '0' AND A.GroupCode = '" & pf_SqlText(gCompanyCode) & "' AND " & _
                                             "      C.GroupCode = '" & pf_SqlText(gCompanyCode) & "' AND " & _
                                             "      ISNULL(C.EntityCode , 0) = ISNULL('" & pf_SqlText(cboEntity.Text("Fin_Entity_Main_Code")) & "', 0) AND " & _
-                                            "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "'), 106) AND " & _
+                                            "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'), 106) AND " & _
                                             "      AssociateType='" & pf_SqlText(sImportType) & "' AND Fin_Period_Code='" & clsExtended.gf_Period(dtDate.Value) & "' AND " & _
                                             "      (Forex_Debit <> 0 OR Forex_Credit <> 0) "
             End If

@@ -50,7 +50,7 @@ Partial Public Class clsWProcessOBTB
                         "      C.GroupCode = '" & gCompanyCode & "' AND " & _
                         "      ISNULL(C.EntityCode , 0) = ISNULL('" & Replace(cboEntity.Text("Fin_Entity_Main_Code"), "'", "''") & "', 0) AND " & _
                         "      ISNULL(C.SubGroupCode, 0) = '0' AND " & _
-                        "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "'), 106) AND " & _
+                        "      CONVERT(CHAR(25), Trx_Date, 106)=CONVERT(CHAR(25), CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'), 106) AND " & _
                         "      PreAcqType='" & Replace(sImportType, "'", "''") & "' AND Fin_Period_Code=" & gf_Period(dtDate.Value) & " AND " & _
                         "      C.EntityHistoryCode='" & Replace(cboEntityInvestInfo.Text("InvestingCompanyCode"), "'", "''") & "'" & _
                         " GROUP BY A.Fin_COA_Code, COA_Code, A.Description, ISNULL(Forex_ImportRate,0), C.AccSource"
