@@ -382,7 +382,7 @@ Partial Public Class clsImportGroup
             End If
 
         Catch ex As Exception
-            pf_RetrieveCOALevelOne = False
+            pf_RetrieveCOALevelOne = Nothing
             gclsError.gf_ErrorHandler(ex, True)
         End Try
 

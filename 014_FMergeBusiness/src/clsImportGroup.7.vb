@@ -41,7 +41,7 @@ Partial Public Class clsImportGroup
 
         Catch ex As Exception
 
-            pf_RetrieveCOALevelThree = False
+            pf_RetrieveCOALevelThree = Nothing
             gclsError.gf_ErrorHandler(ex, True)
 
         End Try
@@ -78,7 +78,7 @@ Partial Public Class clsImportGroup
 
         Catch ex As Exception
 
-            pf_RetrieveCOALevelFour = False
+            pf_RetrieveCOALevelFour = Nothing
             gclsError.gf_ErrorHandler(ex, True)
 
         End Try
@@ -236,7 +236,7 @@ Partial Public Class clsImportGroup
 
         Catch ex As Exception
 
-            pf_RetrieveCountry = False
+            pf_RetrieveCountry = Nothing
             gclsError.gf_ErrorHandler(ex, True)
 
         End Try
