@@ -61,7 +61,9 @@ Partial Public Class clsImportGroup
                     gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, "Finproc_Trx_CashFlow_MainInsert", pParam3, pParam4, pParam5, pParam6, pParam7, pParam8, pParam9)
 
                     ' A sub-group that resolves to a code takes priority over the entity for the
-                    ' currency rate. A rate of 0 or less never overwrites dCurRate.
+                    ' currency rate. A rate of 0 or less is not applied, so dCurRate stays 1 for that
+                    ' header and the amounts are not converted.
+                    dCurRate = 1
                     If clsExtended.IsDBStrNull(pParam5.Value) > "" Then
                         If clsExtended.gf_RetrieveCurrency(pParam5.Value, "") > 0 Then
                             dCurRate = clsExtended.gf_RetrieveCurrency(pParam5.Value, "")
