@@ -26,6 +26,34 @@ Public Class BusinessRulesTests
         Assert.Equal("Data Source=.\SQLEXPRESS;AttachDbFilename=" & sFolder & "\Console.mdf;Integrated Security=True;Connect Timeout=30;User Instance=false", clsConnection.strConnection)
     End Sub
 
+    <Fact>
+    Public Sub SettingsFileCanBeLoadedAgainAfterAnUnreadableOne()
+        Dim sFolder As String = NewFolder()
+        Dim sFile As String = Path.Combine(sFolder, "FMerge_Info.lic")
+        File.WriteAllText(sFile, "<NewDataSet><M_FinmergeServer>")
+        clsData.sSQLIntanceName = "SQLEXPRESS"
+        ' The unreadable file's error message is closed.
+        Dim closer As New Timer With {.Interval = 100}
+        AddHandler closer.Tick, Sub()
+                                    For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                        If frm.GetType.Name = "MessageBoxForm" Then frm.Close()
+                                    Next
+                                End Sub
+        closer.Start()
+        Assert.False(clsConnection.gf_LoadLocalConnection(sFolder))
+        closer.Dispose()
+
+        Dim ds As New DataSet
+        Dim dt As DataTable = ds.Tables.Add("M_FinmergeServer")
+        dt.Columns.Add("IsNetwork", GetType(Boolean))
+        dt.Columns.Add("ServerName")
+        dt.Columns.Add("UserId")
+        dt.Columns.Add("UserPassword")
+        dt.Rows.Add(False, "", "", "")
+        ds.WriteXml(sFile, XmlWriteMode.WriteSchema)
+        Assert.True(clsConnection.gf_LoadLocalConnection(sFolder))
+    End Sub
+
     <Theory>
     <InlineData(Nothing, 0.0)>
     <InlineData("", 0.0)>
