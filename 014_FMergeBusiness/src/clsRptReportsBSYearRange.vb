@@ -551,6 +551,8 @@ Public Class clsRptReportsBSYearRange
                 Exit Function
             End If
         Catch ex As Exception
+            gf_Validate = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
