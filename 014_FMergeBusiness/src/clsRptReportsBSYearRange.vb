@@ -311,7 +311,7 @@ Public Class clsRptReportsBSYearRange
 
     ''' <summary>
     ''' Fills the stored procedure parameters from the pickers and shows the report. If any step
-    ''' throws, no report is shown and no message appears.
+    ''' throws, no report is shown and the error is reported.
     ''' </summary>
     Public Sub gf_ProcessReportYearRange(ByRef MdiMain As System.Windows.Forms.Form, _
                                          ByRef Rpt_Container As MelbeTor.Rpt_Container, _
@@ -397,6 +397,7 @@ Public Class clsRptReportsBSYearRange
             objDataset = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, sStoreProcName, setting, parent, Entity, FFromYear, FToYear, repPeriod, repPeriodLastYr, Level, Remove_Zero, GroupOnly, ShowAccount, ProofOf_MI, CustomizeNo, latestYrLeft, CustomDetailTotalOnly)
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, objDataset, ReportTitle, RptFileName, ReportUrl, sEntityName, strHeaderTitle))
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
