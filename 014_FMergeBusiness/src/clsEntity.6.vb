@@ -333,7 +333,7 @@ Partial Public Class clsEntity
             End With
             'Audit Trial for Deleting records from Trx_TBImport_Associate_Default and Trx_TBImport_Associate_Default_Detail Table    
 
-            If gf_RetrieveDeleteRecordImportAss(strBatchName) = 1 Then
+            If gf_RetrieveDeleteRecordImportAss(strBatchName, True) = 1 Then
 
                 If Not gf_AuditTrialInsert(sFormName, "", "", "", "", strBatchName, "", "", "", "", "", "", "", "", "Delete", True, "") Then
                     gf_RollbackTrans()
@@ -528,10 +528,10 @@ Partial Public Class clsEntity
     End Function
 
     ''' <summary>
-    ''' Returns 1 when the group has saved rows under this batch name, and 0 otherwise, including on
-    ''' any error.
+    ''' Returns 1 when the group has saved rows under this batch name, and 0 otherwise. An error is
+    ''' passed on to gf_SaveRecordAss, which rolls back; other callers get 0 and the error is shown.
     ''' </summary>
-    Public Function gf_RetrieveDeleteRecordImportAss(ByRef sBatchName As String) As Integer
+    Public Function gf_RetrieveDeleteRecordImportAss(ByRef sBatchName As String, Optional ByVal blnPassError As Boolean = False) As Integer
         Dim ds As DataSet
         Dim iExists As Integer = 0
         Dim NoOfBatch As Integer
@@ -579,6 +579,8 @@ Partial Public Class clsEntity
             gf_RetrieveDeleteRecordImportAss = iExists
         Catch ex
             gf_RetrieveDeleteRecordImportAss = 0
+            If blnPassError Then Throw
+            gclsError.gf_ErrorHandler(ex, True)
             Exit Function
         End Try
     End Function
