@@ -65,8 +65,7 @@ Public Class clsMTBRawDataProfile
             ' Lists the group's companies with entity types 1, 2 or 5, in EntityFrontCode order.
             ' Each company is matched to its latest history row by TrxDate and to its open history
             ' row (EndDate IS NULL). The inner join to M_EntityType and the WHERE conditions on B
-            ' drop companies with no history. The EndDate subquery must return at most one row per
-            ' company, or the whole query fails.
+            ' drop companies with no history. With several open rows the highest code is used.
             Dim strSQL As String = "SELECT A.Fin_Entity_Main_Code, A.Description, A.Short_Description " & _
             "FROM M_Entity_Main A WITH (NOLOCK) " & _
             "LEFT JOIN Trx_Entity_History B WITH (NOLOCK) ON " & _
@@ -76,7 +75,7 @@ Public Class clsMTBRawDataProfile
             " WHERE A.Group_Code = '" & GroupId & "' AND " & _
             "      B.TrxDate=(SELECT Max(TrxDate) FROM Trx_Entity_History WITH (NOLOCK)  " & _
             "                 WHERE Trx_Entity_History.Fin_Entity_Main_Code= A.Fin_Entity_Main_Code) AND " & _
-            "      B.EntityHistoryCode= (SELECT EntityHistoryCode FROM Trx_Entity_History WITH (NOLOCK) " & _
+            "      B.EntityHistoryCode= (SELECT MAX(EntityHistoryCode) FROM Trx_Entity_History WITH (NOLOCK) " & _
             "                            WHERE Trx_Entity_History.Fin_Entity_Main_Code= A.Fin_Entity_Main_Code AND EndDate IS NULL) AND " & _
             "      D.EntityTypeCode IN (1,2,5) ORDER BY EntityFrontCode"
             dsTBFormat = FMergeBusiness.clsConnection.gf_ExecuteDataset(strSQL)

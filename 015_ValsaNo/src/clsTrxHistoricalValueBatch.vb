@@ -104,9 +104,8 @@ Public Class clsTrxHistoricalValueBatch
             ' The year type captured here is shown in lblPeriod.
             pgTransactionYearType = TransactionYearType
 
-            ' Each entity's history row must have both the latest TrxDate and no EndDate. The
-            ' EndDate IS NULL subquery must return at most one row per entity, or SQL Server
-            ' raises an error.
+            ' Each entity's history row must have both the latest TrxDate and no EndDate. With
+            ' several open rows the highest code is used.
             strQuery = "SELECT A.Fin_Entity_Main_Code, Group_Code, A.Description, A.IsGroup, IsNull(C.Description,'-') as GroupName, " & _
                         "       D.Description as EntityType , B.Imediate_Holding_Company_Code, B.TrxDate " & _
                         "FROM M_Entity_Main A WITH (NOLOCK) " & _
@@ -118,7 +117,7 @@ Public Class clsTrxHistoricalValueBatch
                         "      B.TrxDate=(SELECT Max(TrxDate) FROM Trx_Entity_History WITH (NOLOCK) " & _
                         "                 WHERE Trx_Entity_History.Fin_Entity_Main_Code= A.Fin_Entity_Main_Code)" & _
                         " AND       B.EntityHistoryCode= " & _
-                        "(SELECT EntityHistoryCode FROM Trx_Entity_History WITH (NOLOCK) " & _
+                        "(SELECT MAX(EntityHistoryCode) FROM Trx_Entity_History WITH (NOLOCK) " & _
                         "                            WHERE Trx_Entity_History.Fin_Entity_Main_Code= A.Fin_Entity_Main_Code AND " & _
                         "                                  EndDate IS NULL)" & _
                         " AND       A.Fin_Entity_Main_Code IN " & _

@@ -176,7 +176,7 @@ Public Class clsW_BatchXBRL_Tranx
                         "        WHERE A.Group_Code = '" & GroupId & "' AND " & _
                         "              B.TrxDate=(SELECT Max(TrxDate) FROM Trx_Entity_History WITH (NOLOCK) " & _
                         "                         WHERE Trx_Entity_History.Fin_Entity_Main_Code= A.Fin_Entity_Main_Code) AND " & _
-                        "              B.EntityHistoryCode= (SELECT EntityHistoryCode FROM Trx_Entity_History WITH (NOLOCK) " & _
+                        "              B.EntityHistoryCode= (SELECT MAX(EntityHistoryCode) FROM Trx_Entity_History WITH (NOLOCK) " & _
                         "                                    WHERE Trx_Entity_History.Fin_Entity_Main_Code= A.Fin_Entity_Main_Code AND EndDate IS NULL) AND " & _
                         "              D.EntityTypeCode IN (1,2,5) " & _
                         "    ) " & _
