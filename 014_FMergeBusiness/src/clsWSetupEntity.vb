@@ -353,17 +353,17 @@ Public Class clsWSetupEntity
                     End If
                 End If
             ElseIf sType = "btnNextPercentage" Then
-                ' These comparisons depend on implicit conversion of the box text to a number. The
-                ' checks run in order and stop at the first failure.
-                If txtTotalShare.Text <= 0 Then
+                ' Empty text counts as 0, so a blank box is refused. The checks run in order and
+                ' stop at the first failure.
+                If IsDBNumberNull(txtTotalShare.Text) <= 0 Then
                     ErrorProvider.SetError(txtTotalShare, clsError.resourcesError.GetString("InvalidTotSharedIssued"))
                     gf_Validate = False
                     Exit Function
-                ElseIf txtNoOfShare.Text <= 0 Then
+                ElseIf IsDBNumberNull(txtNoOfShare.Text) <= 0 Then
                     ErrorProvider.SetError(txtNoOfShare, clsError.resourcesError.GetString("InvalidNoOfShare"))
                     gf_Validate = False
                     Exit Function
-                ElseIf txtParvalue.Text <= 0 Then
+                ElseIf IsDBNumberNull(txtParvalue.Text) <= 0 Then
                     ErrorProvider.SetError(txtParvalue, clsError.resourcesError.GetString("InvalidParvalue"))
                     gf_Validate = False
                     Exit Function
@@ -371,16 +371,16 @@ Public Class clsWSetupEntity
                     ErrorProvider.SetError(txtNoOfShare, clsError.resourcesError.GetString("InvalidNoOfShare2"))
                     gf_Validate = False
                     Exit Function
-                ElseIf txtEntityAssociateCost.Text <= 0 Then
+                ElseIf IsDBNumberNull(txtEntityAssociateCost.Text) <= 0 Then
                     ErrorProvider.SetError(txtEntityAssociateCost, clsError.resourcesError.GetString("InvalidtxtEntityAssociateCost"))
                     gf_Validate = False
                     Exit Function
-                ElseIf txtExchangeRate.Text.Trim <= 0 Then
+                ElseIf IsDBNumberNull(txtExchangeRate.Text.Trim) <= 0 Then
                     ErrorProvider.SetError(txtExchangeRate, clsError.resourcesError.GetString("InvalidCostExchangeRate"))
                     txtExchangeRate.Focus()
                     gf_Validate = False
                     Exit Function
-                ElseIf txtTotalInvestmentCost.Text.Trim <= 0 Then
+                ElseIf IsDBNumberNull(txtTotalInvestmentCost.Text.Trim) <= 0 Then
                     ErrorProvider.SetError(txtTotalInvestmentCost, clsError.resourcesError.GetString("InvalidTotalInvestmentCost"))
                     txtTotalInvestmentCost.Focus()
                     gf_Validate = False
@@ -470,6 +470,7 @@ Public Class clsWSetupEntity
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
+            gf_Validate = False
         End Try
 
     End Function
