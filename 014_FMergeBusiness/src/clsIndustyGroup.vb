@@ -383,6 +383,7 @@ Public Class clsIndustyGroup
             Return gf_Validate
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
     Public Function RetrieveIndustries(ByRef dgvSelectIndustry As FMerge_DataGridView, ByRef sType As String, Optional ByRef sIndustryGroupCode As String = "") As System.Data.DataSet
