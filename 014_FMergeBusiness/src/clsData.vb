@@ -318,7 +318,7 @@ Public MustInherit Class clsData
                             lkpthm.MaxLength = dTemp.Tables(0).Columns.Item(ctrl.Tag).MaxLength
                         End If
                     Else
-                        gf_SetMaxlength(ctrl, dTemp)
+                        gf_SetMaxlength((ctrl), dTemp)
                     End If
                 Else
                     If ctrl.Tag <> "" Then
@@ -349,12 +349,12 @@ Public MustInherit Class clsData
                                 txtCtrl = CType(ctrl, TextBoxBase)
                                 txtCtrl.MaxLength = dTemp.Tables(0).Columns.Item(txtCtrl.Tag).MaxLength
                             Case ctrl.Controls.Count > 0
-                                gf_SetMaxlength(ctrl, dTemp)
+                                gf_SetMaxlength((ctrl), dTemp)
                         End Select
 
                     Else
                         If ctrl.Controls.Count > 0 Then
-                            gf_SetMaxlength(ctrl, dTemp)
+                            gf_SetMaxlength((ctrl), dTemp)
                         End If
                     End If
                 End If
@@ -564,7 +564,7 @@ Public MustInherit Class clsData
         Dim bTab As Boolean
         For Each ctrl In inForm.Controls
             ' Finds the first TabControl directly inside a top-level BlendPanel. The Cancel branch
-            ' selects its second page, so it must have at least two.
+            ' selects its second page when one is found with at least two.
             If TypeOf ctrl Is BlendPanel Then
                 c = ctrl
                 For Each c In c.Controls
@@ -589,7 +589,7 @@ Public MustInherit Class clsData
                     Case DialogResult.Cancel
                         inForm.Show()
                         inForm.Refresh()
-                        tab.SelectedIndex = 1
+                        If tab IsNot Nothing AndAlso tab.TabPages.Count > 1 Then tab.SelectedIndex = 1
                 End Select
             Else
                 ' With nothing modified, the form closes without asking.
@@ -664,9 +664,9 @@ Public MustInherit Class clsData
         frmName.Tag = frmName.Name
         frmName.MaximizeBox = True
         frmName.KeyPreview = True
-        frmName.Show()
         'Upddated on 20101004 [sets the starting position of the form at runtime]
         frmName.StartPosition = FormStartPosition.CenterScreen
+        frmName.Show()
         frmName.MaximizeBox = True
         frmName.BringToFront()
     End Sub
@@ -1408,6 +1408,7 @@ Public MustInherit Class clsData
     End Function
     Shared Function gf_LoadLocalSaveFormDefaultDir(ByRef sFormName As String, ByRef sConsoleDefaultDir As String, ByRef sVBProject As String) As Boolean
         Try
+            gf_LoadLocalSaveFormDefaultDir = True
             Dim dtX() As DataRow
             Dim dtTemp As New DataTable
             Dim sDefaultDir As String = ""
@@ -1498,6 +1499,7 @@ Public MustInherit Class clsData
             ' The whole dataset is written back each time, including rows for other groups and
             ' forms held in memory.
             SaveFormDefaultValueDS.WriteXml(sLocalXMLFile, XmlWriteMode.WriteSchema)
+            gf_SetDefaultDir = True
 
         Catch ex As Exception
 
