@@ -99,7 +99,7 @@ Public Class clsExtended
             '^ ************************************************************************************************
             '^ To check if value of the ojects is nothing, if yes return 0
             '^ ************************************************************************************************
-            Select Case objCtrl
+            Select Case True
                 Case Is = objCtrl Is Nothing
                     Return 0
             End Select
