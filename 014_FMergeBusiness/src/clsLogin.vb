@@ -299,6 +299,11 @@ gf_Validate_ErrHandler:
             sDomainName = sADDomain
             sUserName = sDomainName & "\" & txtUserId.Text
             sPassword = txtPassword.Text
+            If sPassword = "" Then
+                Call gf_InvalidLogin()
+                gf_ValidateActiveDirectory = False
+                GoTo gf_ValidateActiveDirectory_ErrHandler
+            End If
 
             'Active Directory Here
             arrADDomain = sDomainName.Split("."c)
