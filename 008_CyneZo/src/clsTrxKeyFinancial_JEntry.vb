@@ -217,14 +217,13 @@ Public Class clsTrxKeyFinancial_JEntry
                 .Columns.Insert(5, New FMerge_DataGridViewEntry.LookupColumn())
                 .Columns(5).HeaderText = "Customer Location"
                 .Columns(5).Tag = "Fin_CountryCode"
-                ' "Customer Location" has 17 characters, so the width is 119 pixels. Column 6
-                ' reuses this header length and gets the same width.
+                ' "Customer Location" has 17 characters, so the width is 119 pixels.
                 .Columns(5).Width = Len(.Columns(5).HeaderText) * 7
 
                 .Columns.Insert(6, New FMerge_DataGridViewEntry.LookupColumn())
                 .Columns(6).HeaderText = "Assets Location"
                 .Columns(6).Tag = "Fin_CountryCode"
-                .Columns(6).Width = Len(.Columns(5).HeaderText) * 7
+                .Columns(6).Width = Len(.Columns(6).HeaderText) * 7
 
             End With
 
