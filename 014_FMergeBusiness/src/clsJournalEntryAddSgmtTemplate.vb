@@ -218,7 +218,7 @@ Public Class clsJournalEntryAddSgmtTemplate
             End If
 
             If cboLevelFour.Text.Trim = "" Then
-                ErrorProvider.SetError(cboSegmentType, gclsError.resourcesError.GetString("NoLevelFourCOA"))
+                ErrorProvider.SetError(cboLevelFour, gclsError.resourcesError.GetString("NoLevelFourCOA"))
                 Return False
             End If
 
