@@ -1137,7 +1137,7 @@ Public Class clsTrxKeyFinancial_JEntry
         'Validate duplicate journal number.
         Dim dsCode As DataSet
         ' This returns False when another journal of this group has the same number. A non-numeric
-        ' code or any error also returns False, which is treated as a duplicate.
+        ' code or any error is passed on to the caller.
         Dim sSqlString As String
         Dim iFinCode As Integer
         Dim ex As Exception
@@ -1187,7 +1187,7 @@ Public Class clsTrxKeyFinancial_JEntry
             End With
 
         Catch ex
-            gf_Validate = False
+            Throw
         End Try
 
 
