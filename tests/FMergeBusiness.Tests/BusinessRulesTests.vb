@@ -65,6 +65,26 @@ Public Class BusinessRulesTests
     End Sub
 
     <Fact>
+    Public Sub ZeroIsANumberNotANull()
+        Assert.Equal(0, clsExtended.IsDBNumberNothing(0))
+        Assert.Null(clsExtended.IsDBNumberNothing(DBNull.Value))
+        Assert.Equal(Strings.FormatNumber(0), clsExtended.FormatNumber(0))
+    End Sub
+
+    <Fact>
+    Public Sub FormatDateDropsTheTimeUnderADayFirstCulture()
+        Dim oldCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+            Dim dtValue As Date = New Date(2026, 12, 25, 14, 30, 0)
+            clsExtended.FormatDate(dtValue)
+            Assert.Equal(New Date(2026, 12, 25), dtValue)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = oldCulture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WholeNumberFormatRoundsAndGroupsThousands()
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
         Assert.Equal("1,235", clsExtended.FormatNumber(1234.5, False))
