@@ -203,6 +203,10 @@ Public Class M_BudgetPlanSetup
     End Sub
 
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
+        Dim sPrevText As String = txtCode.Text
+        Dim sPrevDesc As String = txtDescription.Text
+        Dim PrevDirty As Modified = mblnDirty
         Try
             ' Row 0 is the top of the grid, so Up does nothing there.
             If iCurRow > 0 Then
@@ -215,11 +219,20 @@ Public Class M_BudgetPlanSetup
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            ' A row that fails to load leaves the form on the record it showed before.
+            sFinCode = sPrevCode
+            txtCode.Text = sPrevText
+            txtDescription.Text = sPrevDesc
+            mblnDirty = PrevDirty
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
+        Dim sPrevText As String = txtCode.Text
+        Dim sPrevDesc As String = txtDescription.Text
+        Dim PrevDirty As Modified = mblnDirty
         Try
             ' With 5 rows the last index is 4, so Down stops at iCurRow = 4.
             If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then
@@ -229,6 +242,11 @@ Public Class M_BudgetPlanSetup
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            ' A row that fails to load leaves the form on the record it showed before.
+            sFinCode = sPrevCode
+            txtCode.Text = sPrevText
+            txtDescription.Text = sPrevDesc
+            mblnDirty = PrevDirty
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
