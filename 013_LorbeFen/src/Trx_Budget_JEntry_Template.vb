@@ -41,14 +41,15 @@ Public Class Trx_Budget_JEntry_Template
             ' TextChanged handlers enable the grid.
             Me.dgvDetails.Enabled = False
             bIsLoadForm = False
-            ' The security check runs after setup. A user without view rights has the form closed
-            ' immediately.
-            blnIsSecure = gf_ValidateAllowViewForm("BudgetTrans", UserGroupId, False)
-            If blnIsSecure = False Then
-                Me.Close()
-            End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
+        ' The security check runs after setup, also when setup failed. A user without view rights
+        ' has the form closed immediately.
+        blnIsSecure = gf_ValidateAllowViewForm("BudgetTrans", UserGroupId, False)
+        If blnIsSecure = False Then
+            Me.Close()
+        End If
     End Sub
     Private Sub cboInvestingCo_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboInvestingCo.DataCompleteBinding
         cboGroupDetailDataBinding(Me.cboInvestingCo)
@@ -221,11 +222,15 @@ Public Class Trx_Budget_JEntry_Template
             bIsLoadForm = True
             If RetrieveFormData() = True Then
                 Me.tabInfomation.SelectTab("tabpDetails")
+                ' 1 once an existing record is loaded and 0 after clearing; passed to gf_DeleteTrans.
+                intDeleteDirty = 1
+                mblnDirty = Modified.NotSaved
+            Else
+                ' Nothing was loaded, so no record is held for a delete or an update.
+                sFinJournalTemplateCode = ""
+                intDeleteDirty = 0
             End If
             bIsLoadForm = False
-            ' 1 once an existing record is loaded and 0 after clearing; passed to gf_DeleteTrans.
-            intDeleteDirty = 1
-            mblnDirty = Modified.NotSaved
         End If
 
     End Sub
