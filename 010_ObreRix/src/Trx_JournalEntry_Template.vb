@@ -313,11 +313,13 @@ Public Class Trx_JournalEntry_Template
         bIsLoadForm = True
         If RetrieveFormData() Then
             Me.tabInfomation.SelectTab("tabpDetails")
+            intDeleteDirty = 1
+            mblnDirty = clsData.Modified.NoModified
+        Else
+            sFinJournalTemplateCode = ""
+            intDeleteDirty = 0
         End If
         bIsLoadForm = False
-
-        intDeleteDirty = 1
-        mblnDirty = clsData.Modified.NoModified
     End Sub
 
 #End Region
