@@ -33,7 +33,6 @@ Public Class Trx_CopyBudgetPlan
     Dim ocboPeriod As New FMerge_LookUp
     Dim pclsCOAImportTB As New clsCOAImportTBBudget
     Dim ErrorProvider As New ErrorProvider
-    Dim fMdiForm As New Form
 
     Public Sub New(ByRef objcboEntity As DrateTix.FMerge_LookUp, ByRef objcboPlan As DrateTix.FMerge_LookUp, _
                     ByRef objcboPeriod As DrateTix.FMerge_LookUp)
@@ -134,7 +133,7 @@ Public Class Trx_CopyBudgetPlan
 
 
             'start thread
-            fMdiForm.Cursor = Cursors.WaitCursor
+            Me.Cursor = Cursors.WaitCursor
             thread1.Priority = Threading.ThreadPriority.Highest
             ' As a background thread it does not keep the process alive once the form closes.
             thread1.IsBackground = True
@@ -272,7 +271,7 @@ Public Class Trx_CopyBudgetPlan
                 End If
             End If
 
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
 
             ' The commit happens only after every step above has succeeded. The form then closes.
             clsConnection.gf_CommitTrans()
@@ -282,9 +281,10 @@ Public Class Trx_CopyBudgetPlan
         Catch ex As Exception
             ' Any exception rolls back the whole copy, including steps that had already succeeded.
             clsConnection.gf_RollbackTrans()
-            fMdiForm.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             pclsError.gf_ErrorHandler(ex)
+        Finally
+            Me.Cursor = Cursors.Default
         End Try
     End Sub
 
