@@ -65,8 +65,7 @@ Public Class clsTrxBudget_JEReminder
 
     End Function
     ''' <summary>
-    ''' If the period lookup fails, the error is caught without a message and the label keeps its
-    ''' old text.
+    ''' If the period lookup fails, the error is reported and the label keeps its old text.
     ''' </summary>
     Public Overloads Function gf_IntializeForm(ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef lblFromPeriod As Label) As Boolean
         Try
@@ -75,7 +74,7 @@ Public Class clsTrxBudget_JEReminder
 
             lblFromPeriod.Text = pgTransactionYearType
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
     Public Function gf_intializeEntity(ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
