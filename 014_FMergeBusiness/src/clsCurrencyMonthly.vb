@@ -247,6 +247,7 @@ Public Class clsCurrencyMonthly
                     drGridRows = Nothing
                 Next
             End With
+            gf_SaveRecord = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
