@@ -122,7 +122,7 @@ Public Class Rpt_NotesListingV2
 
     Private Sub ProcessClick() Handles tlbBsForm.ToolBarbtnProcess_Click
         Try
-            fMdiForm.Cursor = Cursors.WaitCursor
+            Me.Cursor = Cursors.WaitCursor
 
             With pclsRptNotesReportListingV2
                 If .gf_Validate(Me.ErrorProvider, cboFromPeriod, cboToPeriod, cboGroup, cboEntity) = True Then
@@ -145,13 +145,13 @@ Public Class Rpt_NotesListingV2
                 End If
             End With
 
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
 
             ' Pending messages are processed so the cursor reset takes effect right away.
             Application.DoEvents()
 
         Catch ex As Exception
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End Try

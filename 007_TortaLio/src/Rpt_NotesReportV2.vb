@@ -285,7 +285,7 @@ Public Class Rpt_NotesReportV2
       Next
 
       If pclsRpt_NotesReportV2.gf_Validate(ErrorProvider, cboFromPeriod, cboGroup, cboEntity, cboTransaction, cboCategory, cboView, dgReportList, intCounter) = True Then
-        fMdiForm.Cursor = Cursors.WaitCursor
+        Me.Cursor = Cursors.WaitCursor
         ThreadSplash.Priority = System.Threading.ThreadPriority.Highest
         ' As a background thread it does not keep the process alive.
         ThreadSplash.IsBackground = True
@@ -334,10 +334,10 @@ Public Class Rpt_NotesReportV2
         SplashFrom.LoadingCircle1.Active = False
       End If
 
-      fMdiForm.Cursor = Cursors.Default
+      Me.Cursor = Cursors.Default
       Application.DoEvents()
     Catch ex As Exception
-      fMdiForm.Cursor = Cursors.Default
+      Me.Cursor = Cursors.Default
       If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
       MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Try

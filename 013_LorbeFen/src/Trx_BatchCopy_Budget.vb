@@ -9,7 +9,6 @@ Public Class Trx_BatchCopy_Budget
     Private txtCurRate As New DrateTix.FMerge_NumberBox
     Private txtPLCurRate As New DrateTix.FMerge_NumberBox
     Private cboGroup As New DrateTix.FMerge_LookUp
-    Private fMdiForm As New Form()
     Private pclsCOAImportTB As New clsCOAImportTBBudget
     Private ErrorProvider As New System.Windows.Forms.ErrorProvider
 
@@ -145,7 +144,7 @@ Public Class Trx_BatchCopy_Budget
             Call clsExtended.gf_retrieveBudgetCurrency(cboToEntity, txtCurRate, txtCurCode, txtCurDesc, cboToPeriod, "Closing")
             Call clsExtended.gf_retrieveBudgetCurrency(cboToEntity, txtPLCurRate, txtPLCurCode, txtPLCurDesc, cboToPeriod, "Average")
 
-            fMdiForm.Cursor = Cursors.WaitCursor
+            Me.Cursor = Cursors.WaitCursor
             threadProcessBar.Priority = Threading.ThreadPriority.Highest
             threadProcessBar.IsBackground = True
             threadProcessBar.Start()
@@ -326,16 +325,17 @@ Public Class Trx_BatchCopy_Budget
             End If
 
 
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
 
             ' Commit happens only after every step and the entity validation have passed.
             Call gf_CommitTrans()
             MsgBox("Data Copy successfully", MsgBoxStyle.OkOnly, "ObreRix")
         Catch ex As Exception
             Call gf_RollbackTrans()
-            fMdiForm.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
+        Finally
+            Me.Cursor = Cursors.Default
         End Try
 
     End Sub

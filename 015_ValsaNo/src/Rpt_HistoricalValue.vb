@@ -95,7 +95,7 @@ Public Class Rpt_HistoricalValue
         Dim ThreadProgressBar As New Threading.Thread(AddressOf BackgroundProcessBar)
         Try
             If pclsTrxHistoricalValueBatch.gf_Validate(ErrorProvider, dgvDetails, cboPeriod) Then
-                fMdiForm.Cursor = Cursors.WaitCursor
+                Me.Cursor = Cursors.WaitCursor
                 ThreadProgressBar.Priority = Threading.ThreadPriority.Highest
                 ThreadProgressBar.IsBackground = True
                 ' IsBackground lets the process exit even if this thread is still running. It
@@ -104,13 +104,13 @@ Public Class Rpt_HistoricalValue
                 ThreadProgressBar.Start()
                 pclsRptHistoricalValue.gf_ProcessReport(fMdiForm, New Rpt_Container, dgvDetails, cboPeriod)
 
-                fMdiForm.Cursor = Cursors.Default
+                Me.Cursor = Cursors.Default
                 SplashFrom.LoadingCircle1.Active = False
                 ' DoEvents lets the stopped indicator repaint before control returns.
                 Windows.Forms.Application.DoEvents()
             End If
         Catch ex As Exception
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try

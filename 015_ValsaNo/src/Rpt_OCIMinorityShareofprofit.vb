@@ -96,21 +96,21 @@ Public Class Rpt_OCIMinorityShareofprofit
         thread = New Threading.Thread(AddressOf BackgroundProcessBar)
         Try
             If pclsOCIMinorityShareofprofit.gf_Validate(ErrorProvider, cboFromPeriod, cboToPeriod, cboGroup, cboInvestingCo) Then
-                fMdiForm.Cursor = Cursors.WaitCursor
+                Me.Cursor = Cursors.WaitCursor
                 thread.Priority = Threading.ThreadPriority.Highest
                 thread.IsBackground = True
                 ' The progress thread starts before gf_ProcessReport, which runs on this thread
                 ' and blocks until the report is built.
                 thread.Start()
                 pclsOCIMinorityShareofprofit.gf_ProcessReport(fMdiForm, New MelbeTor.Rpt_Container, cboFromPeriod, cboToPeriod, cboGroup, cboInvestingCo, Me)
-                fMdiForm.Cursor = Cursors.Default
+                Me.Cursor = Cursors.Default
                 SplashFrom.LoadingCircle1.Active = False
                 ' Lets pending window messages run so the stopped loading circle and cursor are
                 ' shown.
                 System.Windows.Forms.Application.DoEvents()
             End If
         Catch ex As Exception
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try

@@ -81,7 +81,7 @@ Public Class Rpt_OtherCategory_Import
         Try
             ' If validation fails, nothing else runs and the indicator thread is never started.
             If pclsRptOtherCategoryImport.gf_Validate(ErrorProvider, cboFromPeriod, cboToPeriod, cboEntity) = True Then
-                fMdiForm.Cursor = Cursors.WaitCursor
+                Me.Cursor = Cursors.WaitCursor
 
                 xThreadOrderReceipt.Priority = System.Threading.ThreadPriority.Highest
                 xThreadOrderReceipt.IsBackground = True
@@ -92,14 +92,14 @@ Public Class Rpt_OtherCategory_Import
 
                 ' The cursor is reset and the loading circle is stopped only after
                 ' gf_ProcessReport returns.
-                fMdiForm.Cursor = Cursors.Default
+                Me.Cursor = Cursors.Default
                 SplashFrom.LoadingCircle1.Active = False
 
                 Application.DoEvents()
             End If
         Catch ex As Exception
             ' On an error the cursor is restored, the loading circle stopped and the error shown.
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try
