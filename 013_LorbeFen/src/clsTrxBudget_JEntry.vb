@@ -181,8 +181,7 @@ Public Class clsTrxBudget_JEntry
                 .Columns.Insert(6, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(6).HeaderText = "Assets Location"
                 .Columns(6).Tag = "Fin_CountryCode"
-                ' The width uses column 5's header, which has 17 characters, giving 17 × 7 = 119.
-                .Columns(6).Width = Len(.Columns(5).HeaderText) * 7
+                .Columns(6).Width = Len(.Columns(6).HeaderText) * 7
 
             End With
         Catch ex As Exception

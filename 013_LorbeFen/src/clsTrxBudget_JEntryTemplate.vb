@@ -130,12 +130,12 @@ Public Class clsTrxBudget_JEntryTemplate
                 .Columns.Insert(5, New DrateTix.FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(5).HeaderText = "Customer Location"
                 .Columns(5).Tag = "Fin_CountryCode"
-                .Columns(5).Width = Len(.Columns(4).HeaderText) * 8
+                .Columns(5).Width = Len(.Columns(5).HeaderText) * 8
 
                 .Columns.Insert(6, New DrateTix.FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(6).HeaderText = "Assets Location"
                 .Columns(6).Tag = "Fin_CountryCode"
-                .Columns(6).Width = Len(.Columns(4).HeaderText) * 7
+                .Columns(6).Width = Len(.Columns(6).HeaderText) * 7
 
             End With
 
