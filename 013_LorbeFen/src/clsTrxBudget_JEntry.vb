@@ -931,7 +931,7 @@ Public Class clsTrxBudget_JEntry
 
         ' Returns False when another journal in the group has the same number, and True otherwise.
         ' A code above zero leaves the journal's own row out of the search. A code that cannot be
-        ' converted raises an error here, which also returns False.
+        ' converted raises an error here, which is passed on to the caller.
         Dim lngFinCode As Integer
         Dim strQuerry As String
         Dim dsGeneral As DataSet
@@ -971,7 +971,7 @@ Public Class clsTrxBudget_JEntry
             End With
 
         Catch ex As Exception
-            gf_Validate = False
+            Throw
         End Try
 
 
