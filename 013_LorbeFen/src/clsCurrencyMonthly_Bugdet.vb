@@ -61,7 +61,7 @@ Public Class clsCurrencyMonthly_Bugdet
                 .Columns.Insert(1, New DrateTix.FMerge_DataGridViewEntry.FMerge_TextBox)
                 .Columns(1).Name = "CurrencyCode"
                 .Columns(1).HeaderText = "Currency Code"
-                .Columns(1).Width = Len(.Columns(1).HeaderText)
+                .Columns(1).Width = Len(.Columns(1).HeaderText) * 13
                 .Columns(1).ReadOnly = True
 
                 .Columns.Insert(2, New DrateTix.FMerge_DataGridViewEntry.FMerge_TextBox)
