@@ -864,9 +864,9 @@ Public Class clsTrxBudget_JEntry
             ' Converting through style 106 drops the time part, so the comparison is by whole day.
             strQuerry = "SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK) WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & _
                 "' AND " & _
-                "      CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "') >= " & _
+                "      CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') >= " & _
                 "      CONVERT(DATETIME, CONVERT(CHAR(25), StartDate, 106)) AND " & _
-                "      CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "') <= CONVERT(DATETIME, CONVERT(CHAR(25), EndDate, 106)) "
+                "      CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') <= CONVERT(DATETIME, CONVERT(CHAR(25), EndDate, 106)) "
 
             strNXTYearCode = strQuerry
 
@@ -885,9 +885,9 @@ Public Class clsTrxBudget_JEntry
 
             strQuerry = "SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK) WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & _
                 "' AND " & _
-                "      CONVERT(DATETIME, '" & Format(dtNextDate.Value, "dd MMM yyyy") & "') >= " & _
+                "      CONVERT(DATETIME, '" & dtNextDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') >= " & _
                 "      CONVERT(DATETIME, CONVERT(CHAR(25), StartDate, 106)) AND " & _
-                "      CONVERT(DATETIME, '" & Format(dtNextDate.Value, "dd MMM yyyy") & "') <= CONVERT(DATETIME, CONVERT(CHAR(25), EndDate, 106)) "
+                "      CONVERT(DATETIME, '" & dtNextDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') <= CONVERT(DATETIME, CONVERT(CHAR(25), EndDate, 106)) "
 
 
             strNXTYearCode = strQuerry

@@ -858,7 +858,7 @@ Public Class clsWBudgetProcessTB
             sSql = "SELECT Fin_BudgetJournalCode FROM Trx_Budget_Journal_Main  WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "' AND JournalType = '" & sJournalType & "' AND " &
                    "      EntityCode = '" & cboEntity.Text("Fin_Entity_Main_Code") & "' AND " &
                    "      CONVERT(DATETIME, CONVERT(CHAR(50), JournalDate, 106)) = " &
-                   "      CONVERT(DATETIME, CONVERT(CHAR(50), '" & gf_SearchDate(sFinPeriodCode).ToString("dd MMM yyyy") & "', 106)) AND " &
+                   "      CONVERT(DATETIME, CONVERT(CHAR(50), '" & gf_SearchDate(sFinPeriodCode).ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "', 106)) AND " &
                    "      ISNULL(Fin_BudgetPlan_Code,0) = '" & cboPlan.Text("Fin_BudgetPlan_Code") & "'"
             ds = gf_ExecuteDataset(sSql)
             With ds

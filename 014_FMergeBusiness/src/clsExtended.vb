@@ -454,7 +454,7 @@ Public Class clsExtended
         Dim sPeriod As Integer
         Dim DataSet As DataSet
         Try
-            sSQL = "SET DATEFORMAT mdy SELECT Fin_Period_code FROM M_Period WITH (NOLOCK) WHERE '" & Format(sDate.Date, "dd MMM yyyy") & "' BETWEEN StartDate AND EndDate AND GroupCode='" & gCompanyCode & "'"
+            sSQL = "SET DATEFORMAT mdy SELECT Fin_Period_code FROM M_Period WITH (NOLOCK) WHERE '" & sDate.Date.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' BETWEEN StartDate AND EndDate AND GroupCode='" & gCompanyCode & "'"
             DataSet = gf_ExecuteDataset(sSQL)
             With DataSet.Tables(0)
                 If .Rows.Count > 0 Then

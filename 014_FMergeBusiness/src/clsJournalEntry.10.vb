@@ -68,9 +68,9 @@ Partial Public Class clsJournalEntry
                        "WHERE A.GroupCode = '" & Replace(gCompanyCode, "'", "''") & "' AND " & _
                        "      A.Fin_Year_Code > (SELECT Fin_Year_Code FROM M_Year WITH (NOLOCK) " & _
                        "                         WHERE GroupCode = '" & Replace(gCompanyCode, "'", "''") & "' AND " & _
-                       "                               CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "') >= " & _
+                       "                               CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') >= " & _
                        "                               CONVERT(DATETIME, CONVERT(CHAR(25), StartDate, 106)) AND " & _
-                       "                               CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "') <= " & _
+                       "                               CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') <= " & _
                        "                               CONVERT(DATETIME, CONVERT(CHAR(25), EndDate, 106))) " & _
                        "ORDER BY A.EndDate"
             ElseIf sFieldName = "Quarter" Then
@@ -92,9 +92,9 @@ Partial Public Class clsJournalEntry
                        "SELECT TOP 1 EndDate, Fin_Period_Code " & _
                        "FROM #Quarter " & _
                        "WHERE Fin_Period_Code > (SELECT Fin_Period_Code FROM #Quarter " & _
-                       "                         WHERE CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "') >= " & _
+                       "                         WHERE CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') >= " & _
                        "                               CONVERT(DATETIME, CONVERT(CHAR(25), StartDate, 106)) AND " & _
-                       "                               CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "') <= " & _
+                       "                               CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') <= " & _
                        "                               CONVERT(DATETIME, CONVERT(CHAR(25), EndDate, 106))) " & _
                        "ORDER BY EndDate"
             Else
@@ -105,9 +105,9 @@ Partial Public Class clsJournalEntry
                        "WHERE GroupCode = '" & Replace(gCompanyCode, "'", "''") & "' AND " & _
                        "      Fin_Period_Code > (SELECT Fin_Period_Code FROM M_Period WITH (NOLOCK) " & _
                        "                         WHERE GroupCode = '" & Replace(gCompanyCode, "'", "''") & "' AND " & _
-                       "                               CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "') >= " & _
+                       "                               CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') >= " & _
                        "                               CONVERT(DATETIME, CONVERT(CHAR(25), StartDate, 106)) AND " & _
-                       "                               CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "') <= " & _
+                       "                               CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') <= " & _
                        "                               CONVERT(DATETIME, CONVERT(CHAR(25), EndDate, 106))) " & _
                        "ORDER BY EndDate"
             End If

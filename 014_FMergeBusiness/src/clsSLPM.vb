@@ -243,7 +243,7 @@ Public Class clsSLPM
                     If iRemainDay < iGracePeriodRemainDay Then
                         Dim dEndDate As Date
                         dEndDate = DateAdd("d", iRemainDay, CDate(sServerDate))
-                        sSQL = "UPDATE Trx_SLPM SET EndDate = '" & dEndDate.ToString("dd MMM yyyy") & "'"
+                        sSQL = "UPDATE Trx_SLPM SET EndDate = '" & dEndDate.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "'"
                         clsConnection.gf_ExecuteDataset(sSQL)
 
                         If iRemainDayPrompt >= iGracePeriodRemainDay Then

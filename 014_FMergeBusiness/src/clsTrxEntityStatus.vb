@@ -466,8 +466,8 @@ Public Class clsTrxEntityStatus
             sTemp = "SELECT EntityTypeCode FROM Trx_Entity_History WITH (NOLOCK) " & _
                     "WHERE Fin_Entity_Main_Code = @EntityCode AND " & _
                     "      ISNULL(EndDate,DATEADD(year,99,getdate())) > " & _
-                    "      CONVERT(DATETIME, CONVERT(CHAR(15), '" & dtEndDate.ToString("dd MMM yyyy") & "', 101)) AND " & _
-                    "      CONVERT(DATETIME, CONVERT(CHAR(15), TrxDate, 101)) <= CONVERT(DATETIME, CONVERT(CHAR(15), '" & dtEndDate.ToString("dd MMM yyyy") & "', 101))"
+                    "      CONVERT(DATETIME, CONVERT(CHAR(15), '" & dtEndDate.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "', 101)) AND " & _
+                    "      CONVERT(DATETIME, CONVERT(CHAR(15), TrxDate, 101)) <= CONVERT(DATETIME, CONVERT(CHAR(15), '" & dtEndDate.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "', 101))"
             dstTemp = pf_ExecuteDataset(sTemp, pf_Param("@EntityCode", sFinEntityCode))
 
             With dstTemp

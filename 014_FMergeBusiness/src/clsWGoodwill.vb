@@ -1982,7 +1982,7 @@ Public Class clsWGoodwill
                    & "      SubGroupCode = '" & cboGroup.Text("Fin_Entity_Main_Code") & "' AND " _
                    & "	  AggregateEntityCode = '" & cboEntity.Text("Fin_Entity_Main_Code") & "' AND " _
                    & "      CONVERT(DATETIME, CONVERT(CHAR(25), JournalDate, 106)) = " _
-                   & "      CONVERT(DATETIME, CONVERT(CHAR(25), '" & dtpDate.Value.ToString("dd MMM yyyy") & "', 106)) AND " _
+                   & "      CONVERT(DATETIME, CONVERT(CHAR(25), '" & dtpDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "', 106)) AND " _
                    & "	  AggregateCode='" & IsDBStrNull(txtAggregate.Text).Replace("'", "''") & "'"
             ds = gf_ExecuteDataset(strSQL)
 

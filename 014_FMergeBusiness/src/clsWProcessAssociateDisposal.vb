@@ -611,15 +611,15 @@ Public Class clsWProcessAssociateDisposal
                 ' abbreviation follows the current culture, so the server must be able to parse
                 ' it.
                 sQuery = "SELECT * FROM M_Period WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "' AND Fin_Year_Code = '" & sCurrentYear & "' AND " & _
-                                "      CAST('" & dtDate.Value.ToString("dd MMM yyyy") & "' AS DATETIME) BETWEEN StartDate AND EndDate"
+                                "      CAST('" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' AS DATETIME) BETWEEN StartDate AND EndDate"
             Else
                 If gTransactionYearType = "Quarter" Then
                     sQuery = "SELECT * FROM M_Period WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "' AND Fin_Year_Code = '" & sCurrentYear & "' AND " & _
                                 "      Fin_Quater_Code = '" & stmpQuarter & "' AND " & _
-                                "      CAST('" & dtDate.Value.ToString("dd MMM yyyy") & "' AS DATETIME) BETWEEN StartDate AND EndDate"
+                                "      CAST('" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' AS DATETIME) BETWEEN StartDate AND EndDate"
                 Else
                     sQuery = "SELECT * FROM M_Period WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "' AND Fin_Period_Code = '" & stmpPeriodcode & "' AND " & _
-                                       "      CAST('" & dtDate.Value.ToString("dd MMM yyyy") & "' AS DATETIME) BETWEEN StartDate AND EndDate"
+                                       "      CAST('" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' AS DATETIME) BETWEEN StartDate AND EndDate"
 
                 End If
             End If

@@ -355,7 +355,7 @@ Partial Public Class clsWProcessTB
                         "JournalType = 'EX2' AND " & _
                         "      EntityCode = '" & Replace(sEntityCode, "'", "''") & "' AND " & _
                         "      CONVERT(DATETIME, CONVERT(CHAR(50), JournalDate, 106)) = " & _
-                        "      CONVERT(DATETIME, CONVERT(CHAR(50), '" & dtSysJrDate.ToString("dd MMM yyyy") & "', 106))"
+                        "      CONVERT(DATETIME, CONVERT(CHAR(50), '" & dtSysJrDate.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "', 106))"
 
             lDataset = clsConnection.gf_ExecuteDataset(sSqlStmt)
 
