@@ -16,8 +16,8 @@ Public Class Rpt_Budget
 
     Public Overridable Sub Rpt_Budget_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Try
-            ' Settings are saved only when the user asks for it. The Catch swallows any failure,
-            ' so a save error never stops the form from closing.
+            ' Settings are saved only when the user asks for it. A save error is shown, and the
+            ' form still closes.
             If chkSaveUponClosing.Checked = True Then
                 ' The controls are passed by position and must stay in the order
                 ' gs_Save_Rpt_Budget expects. chkCompare is not among them.
@@ -41,6 +41,7 @@ Public Class Rpt_Budget
                 FMergeBusiness.clsRptFormSetting.gf_SaveDataSet()
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub Close_Click() Handles tlbBsForm.ToolBarbtnClose_Click
@@ -487,7 +488,7 @@ Public Class Rpt_Budget
                         ' The progress thread is started only after both validations pass; on
                         ' failure it is created but never started. IsBackground keeps it from
                         ' holding the process open.
-                        fMdiForm.Cursor = Cursors.WaitCursor
+                        Me.Cursor = Cursors.WaitCursor
                         m_thdProcessBar.Priority = System.Threading.ThreadPriority.Highest
                         m_thdProcessBar.IsBackground = True
                         m_thdProcessBar.Start()
@@ -653,7 +654,7 @@ Public Class Rpt_Budget
 
                         ' Reached only when both validations pass. The Catch below also stops the
                         ' loading circle and shows the error.
-                        fMdiForm.Cursor = Cursors.Default
+                        Me.Cursor = Cursors.Default
                         SplashFrom.LoadingCircle1.Active = False
                         Application.DoEvents()
                     End If
@@ -661,7 +662,7 @@ Public Class Rpt_Budget
                 End If
             End With
         Catch ex As Exception
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try

@@ -14,7 +14,7 @@ Public Class Rpt_Budget_CompareTB
 
 #Region "Method"
     ''' <summary>
-    ''' Any error while saving is swallowed so that closing is never blocked.
+    ''' Any error while saving is shown; closing is never blocked.
     ''' </summary>
     Private Sub Rpt_Budget_CompareTB_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
@@ -23,6 +23,7 @@ Public Class Rpt_Budget_CompareTB
                 clsRptFormSetting.gf_SaveDataSet()
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -278,6 +279,9 @@ Public Class Rpt_Budget_CompareTB
             If prdTemp.Name = "rdAnalysisQuarterly" Then
                 chkCompare.Checked = True
                 chkCompare.Enabled = False
+            Else
+                chkCompare.Checked = False
+                chkCompare.Enabled = False
             End If
         Else
             chkCompare.Checked = False
@@ -301,7 +305,7 @@ Public Class Rpt_Budget_CompareTB
 
             With pclsBudgetCompareTBReport
                 If .gf_Validate(ErrorProvider, Me.cboFromPeriod, Me.cboGroup, Me.cboEntity, Me.cboLevel, Me.cboPlanFrom, Me.cboPlanTo) Then
-                    fMdiForm.Cursor = Cursors.WaitCursor
+                    Me.Cursor = Cursors.WaitCursor
                     ' Highest priority keeps the progress display responsive while the report is
                     ' built on the UI thread.
                     th1.Priority = System.Threading.ThreadPriority.Highest
@@ -339,14 +343,14 @@ Public Class Rpt_Budget_CompareTB
                     End If
                     ' gf_ProcessReport runs on this thread, so the wait cursor and splash stay
                     ' active until the report call returns.
-                    fMdiForm.Cursor = Cursors.Default
+                    Me.Cursor = Cursors.Default
                     SplashFrom.LoadingCircle1.Active = False
                     ' Lets the UI repaint after the splash is turned off.
                     Application.DoEvents()
                 End If
             End With
         Catch ex As Exception
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try

@@ -12,14 +12,14 @@ Public Class Rpt_Budget_Graph
 #Region "Form Method"
     Public Overrides Sub Rpt_Budget_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
         Try
-            ' A failed save is ignored so the form still closes; selections are saved only when
+            ' A failed save is shown and the form still closes; selections are saved only when
             ' the save box is checked.
             If chkSaveUponClosing.Checked Then
                 gs_Save_Rpt_Budget_Graph(Me.Name, rdYearToPeriod, rdYearToQuarter, rdYearToDate, cboGroup, cboEntity, cboLevel, cboPlan, chkRemoveZero, chkShowDetail, chkIncludeOther, chkFavourable, dgReportList, cboAdjustmentGroup, chkActualEqualBudget)
                 gf_SaveDataSet()
             End If
         Catch ex As Exception
-            'do nothing
+            gclsError.gf_ErrorHandler(ex)
         End Try
         '<----- release memory space in Visual Basic------->	
         GC.Collect()
@@ -50,7 +50,7 @@ Public Class Rpt_Budget_Graph
         Try
             Dim llngError As Integer = 0
             If pclsBudgetReport.gf_Validate(Me.ErrorProvider, cboFromPeriod, cboGroup, cboEntity, cboLevel, dgReportList, llngError, cboPlan, Nothing, Nothing, False) Then
-                fMdiForm.Cursor = Cursors.WaitCursor
+                Me.Cursor = Cursors.WaitCursor
 
                 th.Priority = ThreadPriority.Highest
                 ' A background thread will not keep the application running if the form or program
@@ -75,12 +75,12 @@ Public Class Rpt_Budget_Graph
                     End If
                 End If
 
-                fMdiForm.Cursor = Cursors.Default
+                Me.Cursor = Cursors.Default
                 SplashFrom.LoadingCircle1.Active = False
                 Application.DoEvents()
             End If
         Catch ex As Exception
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try

@@ -181,8 +181,7 @@ Public Class clsTrxBudget_JEntry
                 .Columns.Insert(6, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(6).HeaderText = "Assets Location"
                 .Columns(6).Tag = "Fin_CountryCode"
-                ' The width uses column 5's header, which has 17 characters, giving 17 × 7 = 119.
-                .Columns(6).Width = Len(.Columns(5).HeaderText) * 7
+                .Columns(6).Width = Len(.Columns(6).HeaderText) * 7
 
             End With
         Catch ex As Exception
@@ -865,9 +864,9 @@ Public Class clsTrxBudget_JEntry
             ' Converting through style 106 drops the time part, so the comparison is by whole day.
             strQuerry = "SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK) WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & _
                 "' AND " & _
-                "      CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "') >= " & _
+                "      CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') >= " & _
                 "      CONVERT(DATETIME, CONVERT(CHAR(25), StartDate, 106)) AND " & _
-                "      CONVERT(DATETIME, '" & Format(dtDate.Value, "dd MMM yyyy") & "') <= CONVERT(DATETIME, CONVERT(CHAR(25), EndDate, 106)) "
+                "      CONVERT(DATETIME, '" & dtDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') <= CONVERT(DATETIME, CONVERT(CHAR(25), EndDate, 106)) "
 
             strNXTYearCode = strQuerry
 
@@ -886,9 +885,9 @@ Public Class clsTrxBudget_JEntry
 
             strQuerry = "SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK) WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & _
                 "' AND " & _
-                "      CONVERT(DATETIME, '" & Format(dtNextDate.Value, "dd MMM yyyy") & "') >= " & _
+                "      CONVERT(DATETIME, '" & dtNextDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') >= " & _
                 "      CONVERT(DATETIME, CONVERT(CHAR(25), StartDate, 106)) AND " & _
-                "      CONVERT(DATETIME, '" & Format(dtNextDate.Value, "dd MMM yyyy") & "') <= CONVERT(DATETIME, CONVERT(CHAR(25), EndDate, 106)) "
+                "      CONVERT(DATETIME, '" & dtNextDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "') <= CONVERT(DATETIME, CONVERT(CHAR(25), EndDate, 106)) "
 
 
             strNXTYearCode = strQuerry
@@ -932,7 +931,7 @@ Public Class clsTrxBudget_JEntry
 
         ' Returns False when another journal in the group has the same number, and True otherwise.
         ' A code above zero leaves the journal's own row out of the search. A code that cannot be
-        ' converted raises an error here, which also returns False.
+        ' converted raises an error here, which is passed on to the caller.
         Dim lngFinCode As Integer
         Dim strQuerry As String
         Dim dsGeneral As DataSet
@@ -972,7 +971,7 @@ Public Class clsTrxBudget_JEntry
             End With
 
         Catch ex As Exception
-            gf_Validate = False
+            Throw
         End Try
 
 

@@ -60,15 +60,16 @@ Public Class clsTrxCOAImportBudgetTBCountryCustomer
                 Next
             End With
 
-            ' sDebit and sCredit are strings converted implicitly. A non-numeric value throws and
+            ' sDebit and sCredit are strings converted to Decimal. A non-numeric value throws and
             ' goes to the handler.
-            If ((TotDebit - TotCredit) <> sDebit - sCredit) Then
+            If ((TotDebit - TotCredit) <> CDec(sDebit) - CDec(sCredit)) Then
                 gclsError.gf_ErrorHandler("InvalidDebitAmount", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
                 gf_Validate = False
             Else
                 gf_Validate = gf_Validate
             End If
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
@@ -272,8 +273,7 @@ Public Class clsTrxCOAImportBudgetTBCountryCustomer
         Try
 
 
-            ' The result of SaveSummaryRecord is not passed back from here.
-            SaveSummaryRecord(sImportCode, dgvDetails)
+            gf_SaveRecord = SaveSummaryRecord(sImportCode, dgvDetails)
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)

@@ -67,9 +67,9 @@ Public Class clsTrxCOAImportBudgetTBIndustries
                     ContainerFDebit += .Rows(i).Cells("Forex Debit").Value
                     ContainerFCredit += .Rows(i).Cells("Forex Credit").Value
                 Next
-                ' sDebit and sCredit are strings turned into numbers here by implicit conversion.
+                ' sDebit and sCredit are strings turned into Decimal here.
                 ' A non-numeric value throws, and the exception goes to the Catch handler.
-                If (ContainerDebit - ContainerCredit) <> (sDebit - sCredit) Then
+                If (ContainerDebit - ContainerCredit) <> (CDec(sDebit) - CDec(sCredit)) Then
                     gclsError.gf_ErrorHandler("InvalidDebitAmount", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     gf_Validate = False
                     Exit Function
@@ -78,6 +78,7 @@ Public Class clsTrxCOAImportBudgetTBIndustries
             End With
 
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
@@ -316,7 +317,7 @@ Public Class clsTrxCOAImportBudgetTBIndustries
 
         Try
 
-            SaveSummaryRecord(sImportCode, dgvDetails)
+            gf_SaveRecord = SaveSummaryRecord(sImportCode, dgvDetails)
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)

@@ -61,7 +61,9 @@ Partial Public Class clsImportGroup
                     gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, "Finproc_Trx_CashFlow_MainInsert", pParam3, pParam4, pParam5, pParam6, pParam7, pParam8, pParam9)
 
                     ' A sub-group that resolves to a code takes priority over the entity for the
-                    ' currency rate. A rate of 0 or less never overwrites dCurRate.
+                    ' currency rate. A rate of 0 or less is not applied, so dCurRate stays 1 for that
+                    ' header and the amounts are not converted.
+                    dCurRate = 1
                     If clsExtended.IsDBStrNull(pParam5.Value) > "" Then
                         If clsExtended.gf_RetrieveCurrency(pParam5.Value, "") > 0 Then
                             dCurRate = clsExtended.gf_RetrieveCurrency(pParam5.Value, "")
@@ -123,9 +125,9 @@ Partial Public Class clsImportGroup
                     If sImportedCashFlowCode = .Rows(i).Item("Fin_CashFlowCode") Then
                         pParam1.Value = sFinCashFlowCode
                         pParam2.Value = pf_RetrieveTransactionHeader(ldataset, .Rows(i).Item("Fin_CashFlowCode"))
-                        ' The imported amount is multiplied by the rate here. For example, 100 at
-                        ' a rate of 4 is stored as 400.
-                        pParam3.Value = clsExtended.IsDBNumberNull(.Rows(i).Item("Amount")) * dCurRate
+                        ' The imported amount is divided by the rate here. For example, 100 at
+                        ' a rate of 4 is stored as 25.
+                        pParam3.Value = clsExtended.IsDBNumberNull(.Rows(i).Item("Amount")) / dCurRate
                         pParam4.Value = dCurRate
                         ' Forex_Amount keeps the unconverted imported amount, next to the rate
                         ' used.
@@ -359,7 +361,7 @@ Partial Public Class clsImportGroup
             End If
 
         Catch ex As Exception
-            pf_RetrieveEntity = False
+            pf_RetrieveEntity = Nothing
             gclsError.gf_ErrorHandler(ex, True)
         End Try
 
@@ -382,7 +384,7 @@ Partial Public Class clsImportGroup
             End If
 
         Catch ex As Exception
-            pf_RetrieveCOALevelOne = False
+            pf_RetrieveCOALevelOne = Nothing
             gclsError.gf_ErrorHandler(ex, True)
         End Try
 
@@ -407,7 +409,7 @@ Partial Public Class clsImportGroup
             End If
 
         Catch ex As Exception
-            pf_RetrieveCOALevelTwo = False
+            pf_RetrieveCOALevelTwo = Nothing
             gclsError.gf_ErrorHandler(ex, True)
         End Try
 

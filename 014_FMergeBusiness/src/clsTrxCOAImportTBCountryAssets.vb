@@ -74,8 +74,8 @@ Public Class clsTrxCOAImportTBCountryAssets
 
             ' The grid's net (debit − credit) must exactly equal the stored net, with no
             ' tolerance. Example: a grid of 1,000 / 400 nets 600, so stored totals of 900 / 300
-            ' pass. The string arguments are converted to numbers implicitly.
-            If (dblTotalDebit - dblTotalCredit) <> sDebit - sCredit Then
+            ' pass. The string arguments are converted to Decimal.
+            If (dblTotalDebit - dblTotalCredit) <> CDec(sDebit) - CDec(sCredit) Then
                 gclsError.gf_ErrorHandler("InvalidDebitAmount", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
                 gf_Validate = False
                 Exit Function
@@ -83,6 +83,7 @@ Public Class clsTrxCOAImportTBCountryAssets
 
             gf_Validate = gf_Validate
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
@@ -259,10 +260,9 @@ Public Class clsTrxCOAImportTBCountryAssets
             ' returns no rows.
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSQL, prmImportCode, prmType, prmTDebit, prmTCredit, prmRate, prmForexDebit, prmForexCredit)
 
-            sDebit = prmTDebit.Value
-            sCredit = prmTCredit.Value
-            ' Rate and forex totals pass through IsDBNumberNull. Debit and credit are copied as
-            ' they come.
+            ' Every total passes through IsDBNumberNull, so a null total reads as 0.
+            sDebit = clsExtended.IsDBNumberNull(prmTDebit.Value)
+            sCredit = clsExtended.IsDBNumberNull(prmTCredit.Value)
             sRate = clsExtended.IsDBNumberNull(prmRate.Value)
             sForexDebit = clsExtended.IsDBNumberNull(prmForexDebit.Value)
             sForexCredit = clsExtended.IsDBNumberNull(prmForexCredit.Value)
@@ -274,7 +274,7 @@ Public Class clsTrxCOAImportTBCountryAssets
 
     Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
-            Call SaveSummaryRecord(sImportCode, dgvDetails)
+            gf_SaveRecord = SaveSummaryRecord(sImportCode, dgvDetails)
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
         End Try

@@ -65,7 +65,7 @@ Public Class clsTrxCOAImportTBCountryCustomer
             ' Only the net of debit minus credit is compared, not each side. For example, grid
             ' Debit 100 + 50 and Credit 30 give net 120, which passes against a balance of 200
             ' debit and 80 credit. Forex totals take no part in this check.
-            If (dDebit - dCredit) <> (CDbl(sDebit) - CDbl(sCredit)) Then
+            If (dDebit - dCredit) <> (CDec(sDebit) - CDec(sCredit)) Then
                 gclsError.gf_ErrorHandler("InvalidDebitAmount", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                 gf_Validate = False
             Else
@@ -73,6 +73,7 @@ Public Class clsTrxCOAImportTBCountryCustomer
             End If
 
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
@@ -291,10 +292,9 @@ Public Class clsTrxCOAImportTBCountryCustomer
 
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSQL, pcmdAddParameter, pcmdAddParameter7, pcmdAddParameter2, pcmdAddParameter3, pcmdAddParameter4, pcmdAddParameter5, pcmdAddParameter6)
 
-            ' Debit and credit are copied straight from the output values. Rate and forex amounts
-            ' go through IsDBNumberNull before being assigned.
-            sDebit = pcmdAddParameter2.Value
-            sCredit = pcmdAddParameter3.Value
+            ' Every output value goes through IsDBNumberNull, so a null total reads as 0.
+            sDebit = clsExtended.IsDBNumberNull(pcmdAddParameter2.Value)
+            sCredit = clsExtended.IsDBNumberNull(pcmdAddParameter3.Value)
 
             sRate = clsExtended.IsDBNumberNull(pcmdAddParameter4.Value)
             sForexDebit = clsExtended.IsDBNumberNull(pcmdAddParameter5.Value)
@@ -308,7 +308,7 @@ Public Class clsTrxCOAImportTBCountryCustomer
 
     Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry) As Boolean
         Try
-            SaveSummaryRecord(sImportCode, dgvDetails)
+            gf_SaveRecord = SaveSummaryRecord(sImportCode, dgvDetails)
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try

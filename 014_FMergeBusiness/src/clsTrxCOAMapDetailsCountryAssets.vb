@@ -69,6 +69,7 @@ Public Class clsTrxCOAMapDetailsCountryAssets
 
             Exit Function
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
@@ -150,7 +151,7 @@ Public Class clsTrxCOAMapDetailsCountryAssets
             ' into those cells.
             pf_RetrieveDefaultLocationAssetsSegment(sCOAMapCode, subEntityCode, dgvCountry, sFinCOACode)
 
-            Return False
+            Return True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -164,15 +165,13 @@ Public Class clsTrxCOAMapDetailsCountryAssets
             Dim i As Integer
             Dim j As Integer
 
-            ' The map's account is rewritten before the lookup so the Fin_COA_Code filter below
-            ' matches this map. The write happens on every grid load and is outside any
-            ' transaction.
-            clsConnection.gf_ExecuteDataSet("UPDATE Trx_COAMap SET Fin_COA_Code='" & pf_SqlText(sFinCOACode) & "' WHERE Trx_COAMap.COAMap_Code = '" & pf_SqlText(sCOAMapCode) & "'")
+            ' The saved rows are matched by mapping code only, so they still show when another
+            ' account is chosen.
 
             sQuery = "SELECT Trx_COAMap_Details_Country_Assets.* " & _
             "FROM Trx_COAMap WITH (NOLOCK) INNER JOIN Trx_COAMap_Details_Country_Assets WITH (NOLOCK) ON " & _
             "     Trx_COAMap.COAMap_Code = Trx_COAMap_Details_Country_Assets.COAMap_Code WHERE GroupCode = '" & pf_SqlText(gCompanyCode) & "' AND EntityCode ='" & pf_SqlText(FinEntityCode) & "' AND " & _
-            "      Fin_COA_Code='" & pf_SqlText(sFinCOACode) & "' AND Trx_COAMap.COAMap_Code = '" & pf_SqlText(sCOAMapCode) & "'"
+            "      Trx_COAMap.COAMap_Code = '" & pf_SqlText(sCOAMapCode) & "'"
 
             ds = clsConnection.gf_ExecuteDataSet(sQuery)
 
@@ -278,6 +277,7 @@ Public Class clsTrxCOAMapDetailsCountryAssets
             Next
 
             clsConnection.gf_CommitTrans()
+            gf_SaveRecord = True
 
         Catch ex As Exception
             ' Any failure after the transaction has started undoes the whole save, including the

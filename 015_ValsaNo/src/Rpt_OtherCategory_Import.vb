@@ -9,8 +9,8 @@ Public Class Rpt_OtherCategory_Import
     Private Sub Rpt_OtherCategory_Import_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Try
             If chkSaveUponClosing.Checked = True Then
-                ' Only the entity lookup is passed for saving. Any error here is swallowed, so a
-                ' failed save never stops the window from closing.
+                ' Only the entity lookup is passed for saving. A failed save never stops the
+                ' window from closing.
                 clsRptFormSetting.gs_Save_Rpt_OtherCategory_Import(Me.Name, cboEntity)
                 clsRptFormSetting.gf_SaveDataSet()
             End If
@@ -81,7 +81,7 @@ Public Class Rpt_OtherCategory_Import
         Try
             ' If validation fails, nothing else runs and the indicator thread is never started.
             If pclsRptOtherCategoryImport.gf_Validate(ErrorProvider, cboFromPeriod, cboToPeriod, cboEntity) = True Then
-                fMdiForm.Cursor = Cursors.WaitCursor
+                Me.Cursor = Cursors.WaitCursor
 
                 xThreadOrderReceipt.Priority = System.Threading.ThreadPriority.Highest
                 xThreadOrderReceipt.IsBackground = True
@@ -92,14 +92,14 @@ Public Class Rpt_OtherCategory_Import
 
                 ' The cursor is reset and the loading circle is stopped only after
                 ' gf_ProcessReport returns.
-                fMdiForm.Cursor = Cursors.Default
+                Me.Cursor = Cursors.Default
                 SplashFrom.LoadingCircle1.Active = False
 
                 Application.DoEvents()
             End If
         Catch ex As Exception
             ' On an error the cursor is restored, the loading circle stopped and the error shown.
-            fMdiForm.Cursor = Cursors.Default
+            Me.Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try
