@@ -504,7 +504,7 @@ EndLoop:
 
                 ' The column number is turned into its letter name, so column 3 and row 10 read
                 ' "C10" and column 27 reads "AA".
-                sErrMsg = "Error occur in " & sErrorType & " setting cell " & lf_ColumnLetter(iErrorCol) & iErrorRow & " of " & sCurrentWorksheetName & _
+                sErrMsg = "Error occur in " & sErrorType & " setting cell " & (New RalviRel.clsAutomationCOA).GetExcelColumnName(iErrorCol) & iErrorRow & " of " & sCurrentWorksheetName & _
                            " worksheet, please go to Notes To Financial Statement Template for checking"
 
                 pclsW_BatchNotesToAccount.gf_ExcelTemplateValidate(dgvDetail, iRowIndex, 6, sErrMsg)
@@ -516,15 +516,6 @@ CleanQuit:
     End Function
 
 #End Region
-
-    Private Function lf_ColumnLetter(ByVal iCol As Integer) As String
-        Dim sName As String = ""
-        Do While iCol > 0
-            sName = Chr(65 + (iCol - 1) Mod 26) & sName
-            iCol = (iCol - 1) \ 26
-        Loop
-        Return sName
-    End Function
 
 #Region "gf_SetYTDParameter"
 
