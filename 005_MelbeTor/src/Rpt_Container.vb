@@ -189,7 +189,6 @@ Public Class Rpt_Container
 
                     SaveFileDialog.Filter = "Excel files (*.xls)|*.xls"
                     SaveFileDialog.FileName = Format(Now, "yyyyMMdd") & "_" & Format(Now, "HHmm") & "_" & rpt.Name
-                    SaveFileDialog.CheckFileExists = False
 
                     Dim result As DialogResult = SaveFileDialog.ShowDialog
                     ' Leaving this handler skips any remaining viewers in the loop as well.
@@ -615,7 +614,6 @@ Public Class Rpt_Container
                     ' Unlike the Excel name, this default name carries no time, so same-day
                     ' exports suggest the same file name.
                     SaveFileDialog.FileName = Format(Now, "yyyyMMdd") & "_" & rpt.Name
-                    SaveFileDialog.CheckFileExists = False
 
                     Dim result As DialogResult = SaveFileDialog.ShowDialog
                     If SaveFileDialog.FileName = "" Then Exit Sub
