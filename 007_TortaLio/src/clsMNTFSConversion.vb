@@ -354,7 +354,6 @@ Public Class clsMNTFSConversion
             End With
 
         Catch ex As Exception
-            gf_RetrieveExistingCode = ""
             Throw
         End Try
     End Function

@@ -444,7 +444,6 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
                 End If
             End With
         Catch ex As Exception
-            gf_RetrieveExistingCode = ""
             Throw
         End Try
 

@@ -1150,7 +1150,6 @@ Public Class clsMNTFSJournal
                 End If
             End With
         Catch ex As Exception
-            gf_RetrieveRecord = ""
             Throw
         End Try
     End Function

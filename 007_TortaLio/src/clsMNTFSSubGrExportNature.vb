@@ -689,7 +689,6 @@ Public Class clsMNTFSSubGrExportNature
             End With
 
         Catch ex As Exception
-            gf_RetrieveRecord = ""
             Throw
         End Try
 

@@ -542,7 +542,6 @@ Public Class clsMNTFSTemplatePlan
 
 
         Catch oExcept As Exception
-            gf_RetrieveRecord = ""
             Throw
         End Try
     End Function

@@ -362,7 +362,6 @@ Public Class clsMNotesCategoryType
             dtsResults = Nothing
 
         Catch ex As Exception
-            gf_RetrieveExistingCode = ""
             Throw
         End Try
     End Function

@@ -339,7 +339,6 @@ Public Class clsMNotesSection
 
             dsFinCode = Nothing
         Catch ex As Exception
-            gf_RetrieveExistingCode = ""
             Throw
         End Try
     End Function

@@ -460,7 +460,6 @@ Public Class clsMNotesSubCategory
             dstRetrieve = Nothing
 
         Catch ex As Exception
-            gf_RetrieveExistingCode = ""
             Throw
         End Try
     End Function

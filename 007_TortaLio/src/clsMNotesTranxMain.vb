@@ -502,7 +502,6 @@ Public Class clsMNotesTranxMain
                 End If
             End With
         Catch ex As Exception
-            gf_RetrieveExistingCode = ""
             Throw
         End Try
 

@@ -427,7 +427,6 @@ Public Class clsMNotesTranxSub
                 End If
             End With
         Catch ex As Exception
-            gf_RetrieveExistingCode = ""
             Throw
         End Try
     End Function
