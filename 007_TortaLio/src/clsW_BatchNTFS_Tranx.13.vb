@@ -279,10 +279,7 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
             gf_ExportErrorWorkSheet = True
 
         Catch ex As Exception
-            Try
-                If xlApp IsNot Nothing Then clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
-            Catch
-            End Try
+            If xlApp IsNot Nothing Then clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
             Call gclsError.gf_ErrorHandler(ex, False)
             gf_ExportErrorWorkSheet = False
         End Try
