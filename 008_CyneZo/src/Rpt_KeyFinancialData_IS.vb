@@ -313,10 +313,11 @@ Public Class Rpt_KeyFinancialData_IS
             clsExtended.gf_retrieveLookUpPeriod(cboFromPeriod, lblFromPeriod.Text)
             cboFromPeriod.Focus()
             rdCommonEvent()
-            chkCompare.Checked = False
-            chkCompare.Enabled = False
             If rdAnalysis.Name = "rdAnalysisQuarterly" Then
                 chkCompare.Checked = True
+                chkCompare.Enabled = False
+            Else
+                chkCompare.Checked = False
                 chkCompare.Enabled = False
             End If
         Else
