@@ -97,16 +97,14 @@ Public Class Rpt_KeyFinancialData_RptGrp_OmittedErrorTrack
             'Read FormSetting
             clsRptFormSetting.FormLoad_PreviousFormSetting(Me, Me.Name, False)
 
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        Finally
             'Check user allow view to this form.
             ' If not allow view, Set close form.
             IsAccess = clsData.gf_ValidateAllowViewForm("KeyFinanceRpt", clsData.UserGroupId, True)
             ' Closing inside Load still raises FormClosing, so if the save box ends up checked
             ' after the settings are read, settings are saved even for a user turned away.
-            If IsAccess = False Then Close()
-
-        Catch ex As Exception
-            MessageBox.Show(ex.Message)
-            IsAccess = clsData.gf_ValidateAllowViewForm("KeyFinanceRpt", clsData.UserGroupId, True)
             If IsAccess = False Then Close()
         End Try
     End Sub
