@@ -40,13 +40,10 @@ Public Class M_BI_ReportingGroup
             ' Reset after the grids are initialised so the form opens unmodified.
             mblnDirty = clsData.Modified.NoAction
 
+        Catch ex As Exception
+        Finally
             blnAllowViewForm = clsData.gf_ValidateAllowViewForm("BISetup", clsData.UserGroupId, False)
             If Not blnAllowViewForm Then
-                Me.Close()
-            End If
-
-        Catch ex As Exception
-            If Not clsData.gf_ValidateAllowViewForm("BISetup", clsData.UserGroupId, False) Then
                 Me.Close()
             End If
         End Try
