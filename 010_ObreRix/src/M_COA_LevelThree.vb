@@ -336,14 +336,7 @@ Public Class M_COA_LevelThree
             End If
 
         Catch excError As Exception
-            pclsCOALevelThree.gf_ClearForm(Me)
-            sFinCode = ""
-            sFinCopyCode = ""
-            sCOALevelTwoCode = ""
-            sFinCOALevelTwoCode = "0"
-            DeleteDirty = 0
-            mblnDirty = 0
-            gclsError.gf_ErrorHandler(excError)
+            ClearFailedRecord(excError)
 
         End Try
 
@@ -366,17 +359,25 @@ Public Class M_COA_LevelThree
             End If
 
         Catch excError As Exception
-            pclsCOALevelThree.gf_ClearForm(Me)
-            sFinCode = ""
-            sFinCopyCode = ""
-            sCOALevelTwoCode = ""
-            sFinCOALevelTwoCode = "0"
-            DeleteDirty = 0
-            mblnDirty = 0
-            gclsError.gf_ErrorHandler(excError)
+            ClearFailedRecord(excError)
 
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' A record that failed to load is not kept half filled under its key: the form is cleared
+    ''' and the error is shown.
+    ''' </summary>
+    Private Sub ClearFailedRecord(ByVal ex As Exception)
+        pclsCOALevelThree.gf_ClearForm(Me)
+        sFinCode = ""
+        sFinCopyCode = ""
+        sCOALevelTwoCode = ""
+        sFinCOALevelTwoCode = "0"
+        DeleteDirty = 0
+        mblnDirty = 0
+        gclsError.gf_ErrorHandler(ex)
     End Sub
 
     Private Sub TabInfomation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
