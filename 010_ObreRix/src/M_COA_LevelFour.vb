@@ -371,12 +371,7 @@ Public Class M_COA_LevelFour
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-            pclsCOA_LevelFour.gf_ClearForm(Me)
-            sFinCode = ""
-            sFinCOACopyCode = ""
-            DeleteDirty = 0
-            mblnDirty = Modified.No
-            gclsError.gf_ErrorHandler(ex)
+            ClearFailedRecord(ex)
         End Try
     End Sub
 
@@ -391,13 +386,21 @@ Public Class M_COA_LevelFour
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-            pclsCOA_LevelFour.gf_ClearForm(Me)
-            sFinCode = ""
-            sFinCOACopyCode = ""
-            DeleteDirty = 0
-            mblnDirty = Modified.No
-            gclsError.gf_ErrorHandler(ex)
+            ClearFailedRecord(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A record that failed to load is not kept half filled under its key: the form is cleared
+    ''' and the error is shown.
+    ''' </summary>
+    Private Sub ClearFailedRecord(ByVal ex As Exception)
+        pclsCOA_LevelFour.gf_ClearForm(Me)
+        sFinCode = ""
+        sFinCOACopyCode = ""
+        DeleteDirty = 0
+        mblnDirty = Modified.No
+        gclsError.gf_ErrorHandler(ex)
     End Sub
 
 #End Region
