@@ -219,11 +219,7 @@ Public Class M_COAFormula
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-            pclsCOAFormula.gf_ClearForm(Me)
-            sFinCode = ""
-            DeleteDirty = 0
-            mblnDirty = CType(0, clsData.Modified)
-            gclsError.gf_ErrorHandler(ex)
+            ClearFailedRecord(ex)
         End Try
     End Sub
 
@@ -238,12 +234,20 @@ Public Class M_COAFormula
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-            pclsCOAFormula.gf_ClearForm(Me)
-            sFinCode = ""
-            DeleteDirty = 0
-            mblnDirty = CType(0, clsData.Modified)
-            gclsError.gf_ErrorHandler(ex)
+            ClearFailedRecord(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A record that failed to load is not kept half filled under its key: the form is cleared
+    ''' and the error is shown.
+    ''' </summary>
+    Private Sub ClearFailedRecord(ByVal ex As Exception)
+        pclsCOAFormula.gf_ClearForm(Me)
+        sFinCode = ""
+        DeleteDirty = 0
+        mblnDirty = CType(0, clsData.Modified)
+        gclsError.gf_ErrorHandler(ex)
     End Sub
 #End Region
 
