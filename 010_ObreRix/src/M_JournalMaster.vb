@@ -233,11 +233,7 @@ Public Class M_JournalMaster
                 iCurRow -= 1
             End If
         Catch ex As Exception
-            pclsJournalMaster.gf_ClearForm(Me)
-            sFinCode = ""
-            DeleteDirty = 0
-            mblnDirty = clsData.Modified.No
-            gclsError.gf_ErrorHandler(ex)
+            ClearFailedRecord(ex)
         End Try
     End Sub
 
@@ -256,12 +252,20 @@ Public Class M_JournalMaster
             End If
 
         Catch ex As Exception
-            pclsJournalMaster.gf_ClearForm(Me)
-            sFinCode = ""
-            DeleteDirty = 0
-            mblnDirty = clsData.Modified.No
-            gclsError.gf_ErrorHandler(ex)
+            ClearFailedRecord(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A record that failed to load is not kept half filled under its key: the form is cleared
+    ''' and the error is shown.
+    ''' </summary>
+    Private Sub ClearFailedRecord(ByVal ex As Exception)
+        pclsJournalMaster.gf_ClearForm(Me)
+        sFinCode = ""
+        DeleteDirty = 0
+        mblnDirty = clsData.Modified.No
+        gclsError.gf_ErrorHandler(ex)
     End Sub
 
     Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
