@@ -275,11 +275,7 @@ Public Class M_IndustryMainGroup
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex)
-            ClearForm()
-            sFinCode = ""
-            DeleteDirty = 0
-            mblnDirty = Modified.NewRecord
+            ClearFailedRecord(ex)
         End Try
     End Sub
 
@@ -293,12 +289,20 @@ Public Class M_IndustryMainGroup
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex)
-            ClearForm()
-            sFinCode = ""
-            DeleteDirty = 0
-            mblnDirty = Modified.NewRecord
+            ClearFailedRecord(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A record that failed to load is not kept half filled under its key: the form is cleared
+    ''' and the error is shown.
+    ''' </summary>
+    Private Sub ClearFailedRecord(ByVal ex As Exception)
+        gclsError.gf_ErrorHandler(ex)
+        ClearForm()
+        sFinCode = ""
+        DeleteDirty = 0
+        mblnDirty = Modified.NewRecord
     End Sub
 
     Private Sub TabInfomation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
