@@ -172,12 +172,7 @@ Public Class M_IndustryGroup
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex)
-            Try
-                RetrieveFormData(sFinCode)
-                mblnDirty = 0
-            Catch
-            End Try
+            ReloadCurrentRecord(ex)
         End Try
     End Sub
 
@@ -194,12 +189,20 @@ Public Class M_IndustryGroup
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex)
-            Try
-                RetrieveFormData(sFinCode)
-                mblnDirty = 0
-            Catch
-            End Try
+            ReloadCurrentRecord(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shows the load error, then loads the record under sFinCode again so the form matches the
+    ''' position; a second failure is ignored.
+    ''' </summary>
+    Private Sub ReloadCurrentRecord(ByVal ex As Exception)
+        gclsError.gf_ErrorHandler(ex)
+        Try
+            RetrieveFormData(sFinCode)
+            mblnDirty = 0
+        Catch
         End Try
     End Sub
 
