@@ -2,8 +2,6 @@ Imports FMergeBusiness
 
 Public Class M_ConnServer
 
-    Private mblnServerSaved As Boolean
-
 #Region "Form Event"
 
 
@@ -41,16 +39,14 @@ Public Class M_ConnServer
     End Function
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         If FormValidate() = True Then
-            mblnServerSaved = False
-            Call CreateNewServer()
-            If mblnServerSaved Then
+            If CreateNewServer() Then
                 gclsError.gf_ErrorHandler("NewServerRegisterSuccess", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
                 Me.Close()
             End If
         End If
 
     End Sub
-    Private Sub CreateNewServer()
+    Private Function CreateNewServer() As Boolean
         Dim doDataTable As New DataTable
         Dim DoDataRow As DataRow
         Dim DataSet1 As New DataSet
@@ -84,13 +80,13 @@ Public Class M_ConnServer
             End With
             ''put it back into xml file but overrite first that client setting connection Database
             DataSet1.WriteXml(Strxmllicpath, XmlWriteMode.WriteSchema)
-            mblnServerSaved = True
+            CreateNewServer = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         Finally
             mystream.Close()
         End Try
-    End Sub
+    End Function
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.Close()
     End Sub
