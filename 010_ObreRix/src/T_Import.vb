@@ -41,7 +41,6 @@ Public Class T_Import
 
     Private Sub tlbBsForm_ToolBarbtnImport_Click() Handles tlbBsForm.ToolBarbtnImport_Click
         Dim lblnUnCompress As Boolean
-        Dim intLength As Integer
         Dim strVersion As String
         If chkSetPassword.Checked = True And txtImportPassword.Text = "" Then
             gclsError.gf_ErrorHandler("ImportPasswordReq", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
@@ -102,11 +101,7 @@ Public Class T_Import
                 ' long-running work starts.
                 System.Windows.Forms.Application.DoEvents()
 
-                intLength = 0
-                lblnUnCompress = True
-                intLength = txtImportLocation.Text.IndexOf(".bz")
-
-                If intLength = -1 OrElse Not txtImportLocation.Text.EndsWith(".bz") Then lblnUnCompress = False
+                lblnUnCompress = txtImportLocation.Text.EndsWith(".bz")
 
                 If lblnUnCompress = True Then
                     FMergeBusiness.clsExtended.DecompressFile(txtImportLocation.Text)
