@@ -30,7 +30,6 @@ Public Class Trx_AdditionalSegmentation
     Private dsData As New DataGridView
     Private lFilter As String
     Dim dtTable As DataTable
-    Private bRetrieveFailed As Boolean
 
     Private Sub Trx_AdditionalSegmentation_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         fMdiForm.Dispose()
@@ -462,9 +461,9 @@ Public Class Trx_AdditionalSegmentation
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
                 bIsLoadForm = True
-                RetrieveFormData()
+                Dim blnLoaded As Boolean = RetrieveFormData()
                 bIsLoadForm = False
-                If bRetrieveFailed Then
+                If Not blnLoaded Then
                     sFinCode = sPrevCode
                     Exit Sub
                 End If
@@ -485,9 +484,9 @@ Public Class Trx_AdditionalSegmentation
             If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
                 bIsLoadForm = True
-                RetrieveFormData()
+                Dim blnLoaded As Boolean = RetrieveFormData()
                 bIsLoadForm = False
-                If bRetrieveFailed Then
+                If Not blnLoaded Then
                     sFinCode = sPrevCode
                     Exit Sub
                 End If
@@ -591,24 +590,23 @@ Public Class Trx_AdditionalSegmentation
     End Sub
     ''' <summary>
     ''' Loads the record named by sFinCode and recomputes totals and balance. Exceptions are
-    ''' reported and a failed load is recorded in bRetrieveFailed.
+    ''' reported, and False is returned when the record was not loaded.
     ''' </summary>
-    Private Sub RetrieveFormData()
-        bRetrieveFailed = True
+    Private Function RetrieveFormData() As Boolean
         Try
             With pclsTrxAdditionalSegmentation
                 If .gf_RetrieveRecord(sFinCode, Me.dgvDetails, Me.cboEntity, Me.cboInvestingCo, Me.cboDetailPeriod, Me.txtRemarks, Me.chkIncludeSegment, Me.cboHeader, Me.dgvSummary, Me.cboPeriod, Me.lblDetailPeriod) Then
                     Call .gf_TotalDebitCredit(Me.dgvDetails, Me.txtTotalDebit, Me.txtTotalCredit)
                     Me.txtDiff.TextAlign = HorizontalAlignment.Right
                     Me.txtDiff.Text = FMergeBusiness.clsExtended.FormatNumber((CDbl(Me.txtTotalDebit.Text) + CDbl(Me.txtTotalCredit.Text)), False)
-                    bRetrieveFailed = False
+                    Return True
                 End If
             End With
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
         End Try
-
-    End Sub
+        Return False
+    End Function
 
    
 End Class
