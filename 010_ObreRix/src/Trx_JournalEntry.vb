@@ -240,6 +240,7 @@ Partial Public Class Trx_JournalEntry
                 With oSaveRecurring
                     .StartPosition = FormStartPosition.CenterScreen
                     .ShowDialog()
+                    .Dispose()
                 End With
             End If
         End With

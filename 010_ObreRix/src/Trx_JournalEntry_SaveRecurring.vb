@@ -109,7 +109,7 @@ Public Class Trx_JournalEntry_SaveRecurring
         End If
     End Sub
 
-    Private Sub Trx_JournalEntry_SaveRecurring_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub Trx_JournalEntry_SaveRecurring_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         fMdiForm.Dispose()
     End Sub
 
