@@ -168,12 +168,8 @@ Public Class Rpt_Reports_IS
             clsExtended.gf_retrieveLookUpPeriod(cboFromPeriod, lblFromPeriod.Text)
             cboFromPeriod.Focus()
             rdCommonEvent()
-            chkCompare.Checked = False
+            chkCompare.Checked = (rdAnalysis.Name = "rdAnalysisQuarterly")
             chkCompare.Enabled = False
-            If rdAnalysis.Name = "rdAnalysisQuarterly" Then
-                chkCompare.Checked = True
-                chkCompare.Enabled = False
-            End If
         Else
             chkCompare.Checked = False
             chkCompare.Enabled = False

@@ -297,15 +297,8 @@ Public Class Rpt_Reports_ISTB
             clsExtended.gf_retrieveLookUpPeriod(cboFromPeriod, lblFromPeriod.Text)
             cboFromPeriod.Focus()
             cboEntity.Enabled = True
-            chkCompare.Checked = False
+            chkCompare.Checked = (rd.Name = "rdAnalysisQuarterly")
             chkCompare.Enabled = False
-            If rd.Name = "rdAnalysisQuarterly" Then
-
-                chkCompare.Checked = True
-
-                chkCompare.Enabled = False
-
-            End If
         Else
             chkCompare.Checked = False
             chkCompare.Enabled = False
