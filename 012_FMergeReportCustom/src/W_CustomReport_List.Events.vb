@@ -115,19 +115,7 @@ Partial Public Class W_CustomReport_List
     Private Sub dgFormula_RowsRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles dgFormula.RowsRemoved
         ' Extra range lines follow their rows: keys after the removed rows move down, and lines
         ' of the removed rows are deleted.
-        If dtblExtra IsNot Nothing Then
-            Dim nRangeRow As Integer
-            For i As Integer = dtblExtra.Rows.Count - 1 To 0 Step -1
-                If dtblExtra.Rows(i).RowState <> DataRowState.Deleted Then
-                    nRangeRow = CInt(dtblExtra.Rows(i).Item("RangeRow"))
-                    If nRangeRow > e.RowIndex + e.RowCount Then
-                        dtblExtra.Rows(i).Item("RangeRow") = nRangeRow - e.RowCount
-                    ElseIf nRangeRow > e.RowIndex Then
-                        dtblExtra.Rows(i).Delete()
-                    End If
-                End If
-            Next
-        End If
+        pclsWCustomReport.gs_RemoveExtraRangeRows(dtblExtra, e.RowIndex, e.RowCount)
         Call dgFormula_RowsAdded(sender, Nothing)
     End Sub
 

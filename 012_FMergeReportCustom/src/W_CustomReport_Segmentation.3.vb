@@ -359,19 +359,7 @@ Partial Public Class W_CustomReport_Segmentation
         ' removing row 2 of 4 leaves rows numbered 1 to 3.
         ' Extra range lines follow their rows: keys after the removed rows move down, and lines
         ' of the removed rows are deleted.
-        If dtblExtra IsNot Nothing Then
-            Dim nRangeRow As Integer
-            For i As Integer = dtblExtra.Rows.Count - 1 To 0 Step -1
-                If dtblExtra.Rows(i).RowState <> Data.DataRowState.Deleted Then
-                    nRangeRow = CInt(dtblExtra.Rows(i).Item("RangeRow"))
-                    If nRangeRow > e.RowIndex + e.RowCount Then
-                        dtblExtra.Rows(i).Item("RangeRow") = nRangeRow - e.RowCount
-                    ElseIf nRangeRow > e.RowIndex Then
-                        dtblExtra.Rows(i).Delete()
-                    End If
-                End If
-            Next
-        End If
+        pclsWCustomReport.gs_RemoveExtraRangeRows(dtblExtra, e.RowIndex, e.RowCount)
         Call dgFormula_RowsAdded(sender, Nothing)
     End Sub
 

@@ -646,6 +646,25 @@ Public Class clsW_CustomReport
     End Sub
 
     ''' <summary>
+    ''' Keeps extra range lines with their grid rows after grid rows are removed: keys after the
+    ''' removed rows move down, and lines of the removed rows are deleted.
+    ''' </summary>
+    Public Sub gs_RemoveExtraRangeRows(ByVal dtblExtra As DataTable, ByVal iRowIndex As Integer, ByVal iRowCount As Integer)
+        If dtblExtra Is Nothing Then Exit Sub
+        Dim nRangeRow As Integer
+        For i As Integer = dtblExtra.Rows.Count - 1 To 0 Step -1
+            If dtblExtra.Rows(i).RowState <> DataRowState.Deleted Then
+                nRangeRow = CInt(dtblExtra.Rows(i).Item("RangeRow"))
+                If nRangeRow > iRowIndex + iRowCount Then
+                    dtblExtra.Rows(i).Item("RangeRow") = nRangeRow - iRowCount
+                ElseIf nRangeRow > iRowIndex Then
+                    dtblExtra.Rows(i).Delete()
+                End If
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Build data table For Export To Excel
     ''' </summary>
     ''' <remarks></remarks>
