@@ -67,12 +67,8 @@ Public Class clsExtended
     ''' ************************************************************************************************
     Public Shared Function IsDBNumberNothing(ByVal sValue As Object) As Object
         Try
-            Select Case True
-                Case Is = (IsDBNull(sValue) OrElse sValue Is Nothing)
-                    Return Nothing
-                Case Else
-                    Return CInt(sValue)
-            End Select
+            If IsDBNull(sValue) OrElse sValue Is Nothing Then Return Nothing
+            Return CInt(sValue)
         Catch ex As Exception
             Return Nothing
         End Try
@@ -99,10 +95,7 @@ Public Class clsExtended
             '^ ************************************************************************************************
             '^ To check if value of the ojects is nothing, if yes return 0
             '^ ************************************************************************************************
-            Select Case True
-                Case Is = objCtrl Is Nothing
-                    Return 0
-            End Select
+            If objCtrl Is Nothing Then Return 0
 
             If blnDecimal = False Then
                 Return Format(CDbl(objCtrl), FinmergeIntegerFormat)
