@@ -36,117 +36,91 @@ Partial Public Class clsImport
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_Main_Restore", dtMInvTELNODORSetupMain) Then
                 gf_InvTELNODORSetup_Detail = False
-                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                gf_DropData(lDatasetTemp)
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             sCreateTemp = "CREATE TABLE M_InvTELNODORSetup_Extra_Restore(Fin_InvTELNODORSetupCode Fin_Code_Int NULL, ProjectValueBF Fin_Value NULL, ProjectSalesBF Fin_Value NULL, EstProjectCostBF Fin_Value NULL, AccProjectCostBF Fin_Value NULL, Fin_Sales_Code Fin_Code_Int NULL, Fin_Cost_Code Fin_Code_Int NULL, Fin_UnrealProf_Code Fin_Code_Int NULL, UnrealProfBF Fin_Value NULL, UnrealProfRecognisedBF Fin_Value NULL, Fin_TaxRateCatCode Fin_Code_Int NULL, Fin_DeferTaxCode Fin_Code_Int NULL, DeferTaxAmt Fin_Value NULL, Fin_TaxExpensesCode Fin_Code_Int NULL, Fin_TaxExpCodeRealisation Fin_Code_Int NULL)"
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_Extra_Restore", dtMInvTELNODORSetupExtra) Then
                 gf_InvTELNODORSetup_Detail = False
-                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                gf_DropData(lDatasetTemp)
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             gf_CreateCommonTblStr("M_COA_LevelFour", sCreateTemp)
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_COA_LevelFour_Restore", dtCOALevelFour) Then
                 gf_InvTELNODORSetup_Detail = False
-                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                gf_DropData(lDatasetTemp)
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             gf_CreateCommonTblStr("M_TaxRate_Main", sCreateTemp)
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_TaxRate_Main_Restore", dtTaxRateMain) Then
                 gf_InvTELNODORSetup_Detail = False
-                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                gf_DropData(lDatasetTemp)
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             sCreateTemp = "CREATE TABLE M_InvTELNODORSetup_Tranx_Restore(Fin_InvTELNODORSetupCode Fin_Code_Int NULL, Fin_Year_Code Fin_Code_Int NULL, Fin_Period_Code Fin_Code_Int NULL, SalesAmt Fin_Value NULL, COSAmt Fin_Value NULL, UPRAmt Fin_Value NULL, UPRBalBf Fin_Value NULL, AdjAmt Fin_Value NULL, Addition Fin_Value NULL, UPRCf Fin_Value NULL, DispAmt Fin_Value NULL)"
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_Tranx_Restore", dtMInvTELNODORSetupTranx) Then
                 gf_InvTELNODORSetup_Detail = False
-                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                gf_DropData(lDatasetTemp)
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             sCreateTemp = "CREATE TABLE M_InvTELNODORSetup_Sales_Restore(Fin_InvTELNODORSetupCode Fin_Code_Int NULL, Fin_Year_Code Fin_Code_Int NULL, Fin_Period_Code Fin_Code_Int NULL, EstProjectValueBf Fin_Value NULL, EstProjectValueAdj Fin_Value NULL, EstProjectValueCf Fin_Value NULL, AccProjectSalesBf Fin_Value NULL, AccProjectSalesAdj Fin_Value NULL, RecognisedAmt Fin_Value NULL, AccProjectSalesCf Fin_Value NULL, ProjectSalesPercentage Fin_Currency NULL)"
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_Sales_Restore", dtMInvTELNODORSetupSales) Then
                 gf_InvTELNODORSetup_Detail = False
-                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                gf_DropData(lDatasetTemp)
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             sCreateTemp = "CREATE TABLE M_InvTELNODORSetup_Costs_Restore(Fin_InvTELNODORSetupCode Fin_Code_Int NULL, Fin_Year_Code Fin_Code_Int NULL, Fin_Period_Code Fin_Code_Int NULL, EstProjectCostBf Fin_Value NULL, EstProjectCostAdj Fin_Value NULL, EstProjectCostCf Fin_Value NULL, AccCostIncurredBf Fin_Value NULL, AccCostAdj Fin_Value NULL, CostIncurred Fin_Value NULL, AccCostIncurredCf Fin_Value NULL, ProjectCostsPercentage Fin_Currency NULL)"
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_Costs_Restore", dtMInvTELNODORSetupCosts) Then
                 gf_InvTELNODORSetup_Detail = False
-                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                gf_DropData(lDatasetTemp)
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             sCreateTemp = "CREATE TABLE M_InvTELNODORSetup_UnrealProf_Restore(Fin_InvTELNODORSetupCode Fin_Code_Int NULL, Fin_Year_Code Fin_Code_Int NULL, Fin_Period_Code Fin_Code_Int NULL, PercentageCompletion Fin_Currency NULL, UPRCf Fin_Value NULL, AccUPRRecognisedBf Fin_Value NULL, Recognised Fin_Value NULL, AccUPRRecognisedCf Fin_Value NULL, NetUPR Fin_Value NULL, DispAmt Fin_Value NULL)"
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_UnrealProf_Restore", dtMInvTELNODORSetupUnrealProf) Then
                 gf_InvTELNODORSetup_Detail = False
-                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                gf_DropData(lDatasetTemp)
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             sCreateTemp = "CREATE TABLE M_InvTELNODORSetup_DTA_Restore(Fin_InvTELNODORSetupCode Fin_Code_Int NULL, Fin_Year_Code Fin_Code_Int NULL, Fin_Period_Code Fin_Code_Int NULL, DTABalBf Fin_Value NULL, DTAAdj Fin_Value NULL, DTAUPR Fin_Value NULL, DTATaxRateChanges Fin_Value NULL, DTAUPRRecognised Fin_Value NULL, DTABalCf Fin_Value NULL)"
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_DTA_Restore", dtMInvTELNODORSetupDTA) Then
                 gf_InvTELNODORSetup_Detail = False
-                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                gf_DropData(lDatasetTemp)
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             sCreateTemp = "CREATE TABLE M_InvTELNODORSetup_Disp_Restore(Fin_InvTELNODORSetupCode Fin_Code_Int NULL, Fin_Period_Code Fin_Code_Int NULL, FullyDisp bit NULL, URPBf Fin_Value NULL, URPReconBf Fin_Value NULL)"
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_InvTELNODORSetup_Disp_Restore", dtMInvTELNODORSetupDisp) Then
                 gf_InvTELNODORSetup_Detail = False
-                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                gf_DropData(lDatasetTemp)
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             sCreateTemp = "CREATE TABLE Trx_InvTELNODOR_Monthly_NCI_Restore(Fin_InvTELNODORSetupCode Fin_Code_Int NULL, Fin_Period_Code Fin_Code_Int NULL, NCIPercentage Fin_Currency NULL)"
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("Trx_InvTELNODOR_Monthly_NCI_Restore", dtTrxInvTELNODORMonthlyNCI) Then
                 gf_InvTELNODORSetup_Detail = False
-                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                gf_DropData(lDatasetTemp)
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             gf_CreateCommonTblStr("M_Period", sCreateTemp)
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_Period_Restore", dtPeriod) Then
                 gf_InvTELNODORSetup_Detail = False
-                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                gf_DropData(lDatasetTemp)
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             gf_CreateCommonTblStr("M_Year", sCreateTemp)
             gf_ExecuteDataset(sCreateTemp)
             If Not gf_BulkCopy("M_Year_Restore", dtYear) Then
                 gf_InvTELNODORSetup_Detail = False
-                lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                gf_DropData(lDatasetTemp)
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             ' The procedure is called only after every staging table has been created and filled.
@@ -169,6 +143,7 @@ Partial Public Class clsImport
                 End If
             End If
 
+DropRestoreTables:
             lDatasetTemp = gf_ExecuteDataset(sSQLChk)
             gf_DropData(lDatasetTemp)
         Catch ex As Exception
