@@ -278,58 +278,51 @@ Partial Public Class clsImport
             ' Every restore table must be created and filled before the procedure call, because
             ' the procedure receives only the group code.
             If gf_BulkCopy("M_InterCoDiv_Main_Restore", dtMInterCoDivMain) = False Then
-                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             sSQLcmd1 = "CREATE TABLE M_InterCoDiv_Extra_Restore(Fin_InterCoDiv_Code Fin_Code_Int NULL, Fin_Interim_COA_Code Fin_Code_Int NULL, Fin_DivInc_COA_Code Fin_Code_Int NULL, Fin_NCI_COA_Code Fin_Code_Int NULL, PropDivAmt Fin_Value NULL, PropDivExRate Fin_Currency NULL, Fin_AmtOwn_COA_Code Fin_Code_Int NULL, AmtOwn Fin_Value NULL, AmtOwnEdit bit NULL, LocalAmtOwn Fin_Value NULL, Fin_OtherPay_COA_Code Fin_Code_Int NULL, OtherPayAmt Fin_Value NULL, OtherPayEdit bit NULL, LocalOtherPay Fin_Value NULL, Fin_AmtOwnBy_COA_Code Fin_Code_Int NULL, AmtOwnBy Fin_Value NULL, AmtOwnByRate Fin_Currency NULL, AmtOwnByEdit bit NULL, LocalAmtOwnBy Fin_Value NULL, Remarks nvarchar(500) NULL)"
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_InterCoDiv_Extra_Restore", dtMInterCoDivExtra) = False Then
-                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             sSQLcmd1 = "CREATE TABLE M_InterCoDiv_Jr_Restore(Fin_InterCoDiv_Code Fin_Code_Int NULL, Fin_COA_Code Fin_Code_Int NULL, Debit Fin_Value NULL, Credit Fin_Value NULL, Forex_Rate Fin_Currency NULL, Forex_Debit Fin_Value NULL, Forex_Credit Fin_Value NULL)"
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_InterCoDiv_Jr_Restore", dtMInterCoDivJr) = False Then
-                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
 
             sSQLcmd1 = "CREATE TABLE M_InterCoDiv_CFTrfEnt_Restore(Fin_InterCoDiv_Code Fin_Code_Int NULL, DrFin_COA_Code Fin_Code_Int NULL, CrFin_COA_Code Fin_Code_Int NULL, Amount Fin_Value NULL, ExchangeRate Fin_Currency NULL, LocalAmount Fin_Value NULL, ManualRate bit NULL, EquityRate Fin_Currency NULL, ManualEquityRate bit NULL)"
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_InterCoDiv_CFTrfEnt_Restore", dtMInterCoDivCFTrfEnt) = False Then
-                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             sSQLcmd1 = "CREATE TABLE M_InterCoDiv_CFTrfGrp_Restore(Fin_InterCoDiv_Code Fin_Code_Int NULL, DrFin_COA_Code Fin_Code_Int NULL, CrFin_COA_Code Fin_Code_Int NULL, Amount Fin_Value NULL)"
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_InterCoDiv_CFTrfGrp_Restore", dtMInterCoDivCFTrfGrp) = False Then
-                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             sSQLcmd1 = "CREATE TABLE M_InterCoDiv_CFMovDivPay_Restore(Fin_InterCoDiv_Code Fin_Code_Int NULL, DivPayType Fin_Code_Int NULL, Fin_SubCategoryCode Fin_Code_Int NULL, Fin_TransactionHeaderCode Fin_Code_Int NULL, Amount Fin_Value NULL, ExchangeRate Fin_Currency NULL, LocalAmount Fin_Value NULL, ManualRate bit NULL, EquityRate Fin_Currency NULL, ManualEquityRate bit NULL, FormManualRate bit NULL)"
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_InterCoDiv_CFMovDivPay_Restore", dtMInterCoDivCFMovDivPay) = False Then
-                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             sSQLcmd1 = "CREATE TABLE M_InterCoDiv_CFMovDivRec_Restore(Fin_InterCoDiv_Code Fin_Code_Int NULL, DivRecType Fin_Code_Int NULL, Fin_SubCategoryCode Fin_Code_Int NULL, Fin_TransactionHeaderCode Fin_Code_Int NULL, Amount Fin_Value NULL, ExchangeRate Fin_Currency NULL, LocalAmount Fin_Value NULL, ManualRate bit NULL, EquityRate Fin_Currency NULL, ManualEquityRate bit NULL, FormManualRate bit NULL)"
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_InterCoDiv_CFMovDivRec_Restore", dtMInterCoDivCFMovDivRec) = False Then
-                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             ' dtEntity, dtSubCat, dtCOALevelFour and dtTransHeader are not set in this method.
@@ -338,33 +331,29 @@ Partial Public Class clsImport
             gf_CreateCommonTblStr("M_Entity_Main", sSQLcmd1)
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_Entity_Main_Restore", dtEntity) = False Then
-                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             gf_CreateCommonTblStr("M_CashFlow_SubCategory", sSQLcmd1)
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_CashFlow_SubCategory_Restore", dtSubCat) = False Then
-                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             gf_CreateCommonTblStr("M_COA_LevelFour", sSQLcmd1)
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_COA_LevelFour_Restore", dtCOALevelFour) = False Then
-                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             gf_CreateCommonTblStr("M_CashFlow_TransactionHeader", sSQLcmd1)
             gf_ExecuteDataset(sSQLcmd1)
             If gf_BulkCopy("M_CashFlow_TransactionHeader_Restore", dtTransHeader) = False Then
-                gf_DropData(gf_ExecuteDataset(sSQLcmd))
                 pf_M_InterCoDiv_Detail = False
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             prmCompanyCode = New SqlParameter("@GroupCode", SqlDbType.Int)
@@ -380,6 +369,7 @@ Partial Public Class clsImport
             End If
 
             ' On success the restore tables are dropped as well.
+DropRestoreTables:
             sSQLcmd1 = sSQLcmd
             objDs = gf_ExecuteDataset(sSQLcmd1)
             gf_DropData(objDs)
