@@ -247,38 +247,38 @@ Partial Public Class clsImport
             ' tables created so far before it exits.
             gf_ExecuteDataset(sSql)
                 If gf_BulkCopy("Trx_CashFlow_Extra_Import_Main_Restore", dtTrxCashFlowExtraImportMain) = False Then
-                    gf_DropData(gf_ExecuteDataset(sSqlTbl)) : gf_CashFlowExtraImport = False : Exit Function
+                    gf_CashFlowExtraImport = False : GoTo DropRestoreTables
                 End If
             sSql = "CREATE TABLE Trx_CashFlow_Extra_Import_Mv_Group_Restore(Fin_CashFlow_Extra_Import_Code Fin_Code_Int NULL, Fin_SubCategoryCode Fin_Code_Int NULL, Fin_TransactionHeaderCode Fin_Code_Int NULL, Amount Fin_Value NULL)"
             gf_ExecuteDataset(sSql)
                 If gf_BulkCopy("Trx_CashFlow_Extra_Import_Mv_Group_Restore", dtTrxCashFlowExtraImportMvGroup) = False Then
-                    gf_DropData(gf_ExecuteDataset(sSqlTbl)) : gf_CashFlowExtraImport = False : Exit Function
+                    gf_CashFlowExtraImport = False : GoTo DropRestoreTables
                 End If
             sSql = "CREATE TABLE Trx_CashFlow_Extra_Import_Mv_Entity_Restore(Fin_CashFlow_Extra_Import_Code Fin_Code_Int NULL, Fin_SubCategoryCode Fin_Code_Int NULL, Fin_TransactionHeaderCode Fin_Code_Int NULL, Amount Fin_Value NULL, ExchangeRate Fin_Currency NULL, LocalAmount Fin_Value NULL, ManualRate BIT NULL, EquityRate Fin_Currency NULL, ManualEquityRate BIT NULL)"
             gf_ExecuteDataset(sSql)
                 If gf_BulkCopy("Trx_CashFlow_Extra_Import_Mv_Entity_Restore", dtTrxCashFlowExtraImportMvEntity) = False Then
-                    gf_DropData(gf_ExecuteDataset(sSqlTbl)) : gf_CashFlowExtraImport = False : Exit Function
+                    gf_CashFlowExtraImport = False : GoTo DropRestoreTables
                 End If
             sSql = "CREATE TABLE Trx_CashFlow_Extra_Import_Trf_Group_Restore(Fin_CashFlow_Extra_Import_Code Fin_Code_Int NULL, DrFin_COA_Code Fin_Code_Int NULL, CrFin_COA_Code Fin_Code_Int NULL, Amount Fin_Value NULL)"
             gf_ExecuteDataset(sSql)
                 If gf_BulkCopy("Trx_CashFlow_Extra_Import_Trf_Group_Restore", dtTrxCashFlowExtraImportTrfGroup) = False Then
-                    gf_DropData(gf_ExecuteDataset(sSqlTbl)) : gf_CashFlowExtraImport = False : Exit Function
+                    gf_CashFlowExtraImport = False : GoTo DropRestoreTables
                 End If
             sSql = "CREATE TABLE Trx_CashFlow_Extra_Import_Trf_Entity_Restore(Fin_CashFlow_Extra_Import_Code Fin_Code_Int NULL, DrFin_COA_Code Fin_Code_Int NULL, CrFin_COA_Code Fin_Code_Int NULL, Amount Fin_Value NULL, ExchangeRate Fin_Currency NULL, LocalAmount Fin_Value NULL, ManualRate bit NULL, EquityRate Fin_Currency NULL, ManualEquityRate BIT NULL)"
             gf_ExecuteDataset(sSql)
                 If gf_BulkCopy("Trx_CashFlow_Extra_Import_Trf_Entity_Restore", dtTrxCashFlowExtraImportTrfEntity) = False Then
-                    gf_DropData(gf_ExecuteDataset(sSqlTbl)) : gf_CashFlowExtraImport = False : Exit Function
+                    gf_CashFlowExtraImport = False : GoTo DropRestoreTables
                 End If
             '10control
             sSql = "CREATE TABLE Trx_CashFlow_Extra_Import_ManualForex_Group_Restore(Fin_CashFlow_Extra_Import_Code Fin_Code_Int NULL, Fin_SubCategoryCode Fin_Code_Int NULL, Amount Fin_Value NULL, EffectPostingOne bit NULL, LocalAmount Fin_Value NULL, EffectPostingTwo bit NULL)"
             gf_ExecuteDataset(sSql)
                 If gf_BulkCopy("Trx_CashFlow_Extra_Import_ManualForex_Group_Restore", dtTrxCashFlowExtraImportManualForexGroup) = False Then
-                    gf_DropData(gf_ExecuteDataset(sSqlTbl)) : gf_CashFlowExtraImport = False : Exit Function
+                    gf_CashFlowExtraImport = False : GoTo DropRestoreTables
                 End If
             sSql = "CREATE TABLE Trx_CashFlow_Extra_Import_ManualForex_Entity_Restore(Fin_CashFlow_Extra_Import_Code Fin_Code_Int NULL, Fin_SubCategoryCode Fin_Code_Int NULL, Amount Fin_Value NULL, EffectPostingOne bit NULL, LocalAmount Fin_Value NULL, EffectPostingTwo bit NULL)"
             gf_ExecuteDataset(sSql)
                 If gf_BulkCopy("Trx_CashFlow_Extra_Import_ManualForex_Entity_Restore", dtTrxCashFlowExtraImportManualForexEntity) = False Then
-                    gf_DropData(gf_ExecuteDataset(sSqlTbl)) : gf_CashFlowExtraImport = False : Exit Function
+                    gf_CashFlowExtraImport = False : GoTo DropRestoreTables
                 End If
 
             ' The CREATE statement run on the next line is the one this call leaves in sSql, and
@@ -288,31 +288,31 @@ Partial Public Class clsImport
                 ' This method never fills dtPeriod, dtEntity, dtSubCat, dtCOALevelFour or
                 ' dtTransHeader. They must already hold the reference rows before it runs.
                 If gf_BulkCopy("M_Period_Restore", dtPeriod) = False Then
-                    gf_DropData(gf_ExecuteDataset(sSqlTbl)) : gf_CashFlowExtraImport = False : Exit Function
+                    gf_CashFlowExtraImport = False : GoTo DropRestoreTables
                 End If
 
             gf_CreateCommonTblStr("M_Entity_Main", sSql)
             gf_ExecuteDataset(sSql)
                 If gf_BulkCopy("M_Entity_Main_Restore", dtEntity) = False Then
-                    gf_DropData(gf_ExecuteDataset(sSqlTbl)) : gf_CashFlowExtraImport = False : Exit Function
+                    gf_CashFlowExtraImport = False : GoTo DropRestoreTables
                 End If
 
             gf_CreateCommonTblStr("M_CashFlow_SubCategory", sSql)
             gf_ExecuteDataset(sSql)
                 If gf_BulkCopy("M_CashFlow_SubCategory_Restore", dtSubCat) = False Then
-                    gf_DropData(gf_ExecuteDataset(sSqlTbl)) : gf_CashFlowExtraImport = False : Exit Function
+                    gf_CashFlowExtraImport = False : GoTo DropRestoreTables
                 End If
 
             gf_CreateCommonTblStr("M_COA_LevelFour", sSql)
             gf_ExecuteDataset(sSql)
                 If gf_BulkCopy("M_COA_LevelFour_Restore", dtCOALevelFour) = False Then
-                    gf_DropData(gf_ExecuteDataset(sSqlTbl)) : gf_CashFlowExtraImport = False : Exit Function
+                    gf_CashFlowExtraImport = False : GoTo DropRestoreTables
                 End If
 
             gf_CreateCommonTblStr("M_CashFlow_TransactionHeader", sSql)
             gf_ExecuteDataset(sSql)
                 If gf_BulkCopy("M_CashFlow_TransactionHeader_Restore", dtTransHeader) = False Then
-                    gf_DropData(gf_ExecuteDataset(sSqlTbl)) : gf_CashFlowExtraImport = False : Exit Function
+                    gf_CashFlowExtraImport = False : GoTo DropRestoreTables
                 End If
 
             prmGroupCode = New SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
@@ -337,6 +337,7 @@ Partial Public Class clsImport
 
             End If
 
+DropRestoreTables:
             sSql = sSqlTbl
             drcTemp = gf_ExecuteDataset(sSql)
             gf_DropData(drcTemp)
