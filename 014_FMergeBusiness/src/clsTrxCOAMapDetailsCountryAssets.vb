@@ -149,7 +149,7 @@ Public Class clsTrxCOAMapDetailsCountryAssets
 
             ' This must run after the Select and Inactive columns are added, because it writes
             ' into those cells.
-            pf_RetrieveDefaultLocationAssetsSegment(sCOAMapCode, subEntityCode, dgvCountry, sFinCOACode)
+            pf_RetrieveDefaultLocationAssetsSegment(sCOAMapCode, subEntityCode, dgvCountry)
 
             Return True
         Catch ex As Exception
@@ -158,7 +158,7 @@ Public Class clsTrxCOAMapDetailsCountryAssets
 
     End Function
 
-    Private Sub pf_RetrieveDefaultLocationAssetsSegment(ByRef sCOAMapCode As String, ByRef FinEntityCode As String, ByRef dgDetailEntry As FMerge_DataGridView, ByVal sFinCOACode As String)
+    Private Sub pf_RetrieveDefaultLocationAssetsSegment(ByRef sCOAMapCode As String, ByRef FinEntityCode As String, ByRef dgDetailEntry As FMerge_DataGridView)
         Try
             Dim sQuery As String
             Dim ds As DataSet

@@ -156,7 +156,7 @@ Public Class clsTrxCOAMapDetailsIndustries
             dgvIndustry.Columns("Description").HeaderText = "Country"
 
             'retrieve Default if any
-            pf_RetrieveDefaultBusinessSegment(sCOAMapCode, subEntityCode, dgvIndustry, sFinCOACode)
+            pf_RetrieveDefaultBusinessSegment(sCOAMapCode, subEntityCode, dgvIndustry)
             gf_RetrieveRecord = True
 
         Catch ex As Exception
@@ -168,7 +168,7 @@ Public Class clsTrxCOAMapDetailsIndustries
     ''' Ticks grid rows whose industry code is already saved for this map, scoped to gCompanyCode
     ''' and the entity. It must run after the Select and Inactive columns exist.
     ''' </summary>
-    Private Sub pf_RetrieveDefaultBusinessSegment(ByRef sCOAMapCode As String, ByRef FinEntityCode As String, ByRef dgDetailEntry As DrateTix.FMerge_DataGridView, ByVal sFinCOACode As String)
+    Private Sub pf_RetrieveDefaultBusinessSegment(ByRef sCOAMapCode As String, ByRef FinEntityCode As String, ByRef dgDetailEntry As DrateTix.FMerge_DataGridView)
         Dim dstDefault As DataSet
         Dim strCmd As String
         Dim counter As Integer
