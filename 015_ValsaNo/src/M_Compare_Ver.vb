@@ -332,7 +332,6 @@ Public Class M_Compare_Ver
             End If
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
-            'Do nothing
         End Try
     End Sub
 
@@ -354,7 +353,6 @@ Public Class M_Compare_Ver
             End If
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
-            'Do nothing
         End Try
     End Sub
 
