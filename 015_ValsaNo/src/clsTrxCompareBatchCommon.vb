@@ -399,7 +399,7 @@ Public Class clsTrxCompareBatchCommon
                             If drEntity.Length > 0 Then
                                 EntityDesc = drEntity(0).Item("Short_Description")
                                 gs_ReplaceFileNameNotAllowSpecialChar(EntityDesc)
-                                EntityDesc = EntityDesc.ToLower
+                                EntityDesc = EntityDesc.ToLower.Replace("'", "''")
 
                                 ' File names are padded with a space on each side so the entity
                                 ' description only matches as whole words. For example, "North
@@ -407,7 +407,7 @@ Public Class clsTrxCompareBatchCommon
                                 ' the description "north branch" but not "north". When several
                                 ' files match, the first row in dtExcel wins, and all .xls rows
                                 ' are added before the .xlsx rows.
-                                Dim dr As DataRow() = dtExcel.Select("FileNameNoExtWithSpace LIKE '% " & EntityDesc.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & EntityDesc.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & EntityDesc.Replace("'", "''") & " '")
+                                Dim dr As DataRow() = dtExcel.Select("FileNameNoExtWithSpace LIKE '% " & EntityDesc & " %' OR FileNameNoExtWithSpace = ' " & EntityDesc & " ' OR FileNameNoExtWithSpace LIKE '% " & EntityDesc & " '")
                                 'show excel found
                                 If dr.Length > 0 Then
                                     .Rows(i).Cells("FileName").Value = dr(0).Item("FileName")
@@ -430,9 +430,9 @@ Public Class clsTrxCompareBatchCommon
                                 If drEntity.Length > 0 Then
                                     EntityDesc = drEntity(0).Item("Short_Description")
                                     gs_ReplaceFileNameNotAllowSpecialChar(EntityDesc)
-                                    EntityDesc = EntityDesc.ToLower
+                                    EntityDesc = EntityDesc.ToLower.Replace("'", "''")
 
-                                    Dim dr As DataRow() = dtExcel.Select("FileNameNoExtWithSpace LIKE '% " & EntityDesc.Replace("'", "''") & " %' OR FileNameNoExtWithSpace = ' " & EntityDesc.Replace("'", "''") & " ' OR FileNameNoExtWithSpace LIKE '% " & EntityDesc.Replace("'", "''") & " '")
+                                    Dim dr As DataRow() = dtExcel.Select("FileNameNoExtWithSpace LIKE '% " & EntityDesc & " %' OR FileNameNoExtWithSpace = ' " & EntityDesc & " ' OR FileNameNoExtWithSpace LIKE '% " & EntityDesc & " '")
                                     'show excel found
                                     If dr.Length > 0 Then
                                         .Rows(i).Cells("FileName").Value = dr(0).Item("FileName")
