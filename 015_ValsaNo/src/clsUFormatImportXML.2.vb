@@ -110,7 +110,6 @@ Partial Public Class clsUFormatImportXML
     End Sub
 
     Private Function readXmlFile(ByRef lDataset As DataSet, ByVal sImportLocation As String, ByVal sPassword As String, ByVal sPassStatus As Boolean) As String
-        Dim xmlFS As System.IO.FileStream
         Dim dtblGroupCode As New DataTable
         Dim strGroupCode As String
         Try
@@ -118,26 +117,20 @@ Partial Public Class clsUFormatImportXML
                 'decrypt file 
                 If Decrypt(sImportLocation, sPassword) Then
                     Try
-                        xmlFS = New System.IO.FileStream(sImportLocation, IO.FileMode.Open)
-                        Try
+                        Using xmlFS As New System.IO.FileStream(sImportLocation, IO.FileMode.Open)
                             'read file 
                             lDataset.ReadXml(xmlFS)
-                        Finally
-                            xmlFS.Close()
-                        End Try
+                        End Using
                     Finally
                         'encrypt 
                         Encrypt(sImportLocation, sPassword)
                     End Try
                 End If
             Else
-                xmlFS = New System.IO.FileStream(sImportLocation, IO.FileMode.Open)
-                Try
+                Using xmlFS As New System.IO.FileStream(sImportLocation, IO.FileMode.Open)
                     'read file 
                     lDataset.ReadXml(xmlFS)
-                Finally
-                    xmlFS.Close()
-                End Try
+                End Using
             End If
 
             If lDataset.Tables.Count > 0 Then
@@ -156,17 +149,13 @@ Partial Public Class clsUFormatImportXML
     End Function
 
     Private Function readXmlFile(ByRef lDataset As DataSet, ByVal sImportLocation As String) As Boolean
-        Dim xmlFS As System.IO.FileStream
 
         Dim blnResult As Boolean = True
         Try
-            xmlFS = New System.IO.FileStream(sImportLocation, IO.FileMode.Open)
-            Try
+            Using xmlFS As New System.IO.FileStream(sImportLocation, IO.FileMode.Open)
                 'read file 
                 lDataset.ReadXml(xmlFS)
-            Finally
-                xmlFS.Close()
-            End Try
+            End Using
 
         Catch Exc As Exception
             blnResult = False
