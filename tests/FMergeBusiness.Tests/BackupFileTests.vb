@@ -35,17 +35,12 @@ Public Class BackupFileTests
     Public Sub BackupThatFailsToReadIsReleased()
         Dim sFile As String = Path.Combine(Path.GetTempPath(), "FMergeBackupTests_" & Guid.NewGuid().ToString("N") & ".xml")
         File.WriteAllText(sFile, "<NewDataSet><M_GroupProfile><GroupCode>7</GroupCode>")
-        Dim closer As New Timer With {.Interval = 100}
-        AddHandler closer.Tick, Sub()
-                                    For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                        If frm.GetType.Name = "MessageBoxForm" Then frm.Close()
-                                    Next
-                                End Sub
-        closer.Start()
 
         Dim readXmlFile As MethodInfo = GetType(clsImport).GetMethod("readXmlFile", BindingFlags.Instance Or BindingFlags.NonPublic)
-        Dim sGroupCode As Object = readXmlFile.Invoke(New clsImport, New Object() {New DataSet, sFile, "", False})
-        closer.Dispose()
+        Dim sGroupCode As Object
+        Using New MessageBoxCloser
+            sGroupCode = readXmlFile.Invoke(New clsImport, New Object() {New DataSet, sFile, "", False})
+        End Using
 
         Assert.Equal("", sGroupCode)
         ' The screen may open the file again (to encrypt or delete it) after a failed read.

@@ -33,15 +33,9 @@ Public Class BusinessRulesTests
         File.WriteAllText(sFile, "<NewDataSet><M_FinmergeServer>")
         clsData.sSQLIntanceName = "SQLEXPRESS"
         ' The unreadable file's error message is closed.
-        Dim closer As New Timer With {.Interval = 100}
-        AddHandler closer.Tick, Sub()
-                                    For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                        If frm.GetType.Name = "MessageBoxForm" Then frm.Close()
-                                    Next
-                                End Sub
-        closer.Start()
-        Assert.False(clsConnection.gf_LoadLocalConnection(sFolder))
-        closer.Dispose()
+        Using New MessageBoxCloser
+            Assert.False(clsConnection.gf_LoadLocalConnection(sFolder))
+        End Using
 
         Dim ds As New DataSet
         Dim dt As DataTable = ds.Tables.Add("M_FinmergeServer")

@@ -47,19 +47,14 @@ Public Class RestoreCheckTests
         dsBackup.Tables("M_GroupProfile").Rows.Add(7)
         Dim txtImportLocation As New DrateTix.FMerge_TextBox
         txtImportLocation.Text = clsExport.gf_WriteBackupFile(dsBackup, Path.Combine(sFolder, "FinBackUp-7.xml"), False)
-        Dim closer As New Timer With {.Interval = 100}
-        AddHandler closer.Tick, Sub()
-                                    For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                        If frm.GetType.Name = "MessageBoxForm" Then frm.Close()
-                                    Next
-                                End Sub
-        closer.Start()
         Dim blnError As Boolean
 
         ' No database here: the company lookup fails, and the restore screen must not go on to
         ' import the file as a company that does not exist yet.
-        Dim blnExists As Boolean = New clsImport().checkCompanyExist(txtImportLocation, New DrateTix.FMerge_TextBox, New CheckBox, blnError)
-        closer.Dispose()
+        Dim blnExists As Boolean
+        Using New MessageBoxCloser
+            blnExists = New clsImport().checkCompanyExist(txtImportLocation, New DrateTix.FMerge_TextBox, New CheckBox, blnError)
+        End Using
 
         Assert.False(blnExists)
         Assert.True(blnError)
