@@ -937,13 +937,7 @@ Reject:
             ' returns False.
             gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
             blnRet = False
-            If Not APPExcel Is Nothing Then
-                If WkBook Is Nothing Then
-                    APPExcel.Quit()
-                Else
-                    clsExtended.gf_KillExcelProcess(APPExcel, WkBook)
-                End If
-            End If
+            If Not APPExcel Is Nothing Then clsExtended.gf_KillExcelProcess(APPExcel, WkBook)
         End Try
 
         Return blnRet

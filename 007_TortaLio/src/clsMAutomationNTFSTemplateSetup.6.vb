@@ -238,11 +238,9 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
   
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
-            If MyBook IsNot Nothing Then
+            If ExcelApp IsNot Nothing Then
                 ExcelApp.DisplayAlerts = False
                 clsExtended.gf_KillExcelProcess(ExcelApp, MyBook)
-            ElseIf ExcelApp IsNot Nothing Then
-                ExcelApp.Quit()
             End If
             gf_ExportErrorWorkSheet = False
         End Try

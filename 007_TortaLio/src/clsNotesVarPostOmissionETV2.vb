@@ -568,14 +568,7 @@ Public Class clsNotesVarPostOmissionETV2
 
 
         Catch ex As Exception
-            If oExcel IsNot Nothing Then
-                If owb Is Nothing Then
-                    oExcel.Quit()
-                    If System.Runtime.InteropServices.Marshal.IsComObject(oExcel) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oExcel)
-                Else
-                    Call gf_KillExcelProcess(oExcel, owb)
-                End If
-            End If
+            If oExcel IsNot Nothing Then Call gf_KillExcelProcess(oExcel, owb)
             ' An IOException is shown as a plain message. Any other error goes to the general
             ' error handler. The function returns False.
             If ex.GetType.ToString = "System.IO.IOException" Then

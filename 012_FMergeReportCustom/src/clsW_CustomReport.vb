@@ -1351,9 +1351,7 @@ Public Class clsW_CustomReport
 
         Catch ex As Exception
             gf_ImportFromExcel = False
-            If xlApp IsNot Nothing Then
-                If xlWorkBook Is Nothing Then xlApp.Quit() Else gf_KillExcelProcess(xlApp, xlWorkBook)
-            End If
+            If xlApp IsNot Nothing Then gf_KillExcelProcess(xlApp, xlWorkBook)
         End Try
 
     End Function

@@ -1803,9 +1803,12 @@ Public Class clsExtended
     ''' ************************************************************************************************
     Public Shared Function gf_KillExcelProcess(ByRef xlApp As Microsoft.Office.Interop.Excel.Application, ByRef xlWorkBook As Microsoft.Office.Interop.Excel.Workbook) As Boolean
         Try
-            xlWorkBook.Close()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(xlWorkBook)
-            xlWorkBook = Nothing
+            ' A workbook that never opened is Nothing: Excel is still quit and its process ended.
+            If xlWorkBook IsNot Nothing Then
+                xlWorkBook.Close()
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(xlWorkBook)
+                xlWorkBook = Nothing
+            End If
             xlApp.Quit()
 
             Dim iProcessId As IntPtr
