@@ -149,7 +149,7 @@ Public Class clsTrxCOAMapDetailsCountryCustomer
             dgvCountry.Columns("Description").HeaderText = "Country"
 
             ' This must follow the column setup because it writes the Select and Inactive cells.
-            pf_RetrieveDefaultCustomerLocationSegment(sCOAMapCode, subEntityCode, dgvCountry, sFinCOACode)
+            pf_RetrieveDefaultCustomerLocationSegment(sCOAMapCode, subEntityCode, dgvCountry)
             gf_RetrieveRecord = True
 
         Catch ex As Exception
@@ -157,7 +157,7 @@ Public Class clsTrxCOAMapDetailsCountryCustomer
         End Try
     End Function
 
-    Private Sub pf_RetrieveDefaultCustomerLocationSegment(ByRef sCOAMapCode As String, ByRef FinEntityCode As String, ByRef dgDetailEntry As FMerge_DataGridView, ByVal sFinCOACode As String)
+    Private Sub pf_RetrieveDefaultCustomerLocationSegment(ByRef sCOAMapCode As String, ByRef FinEntityCode As String, ByRef dgDetailEntry As FMerge_DataGridView)
         Try
             Dim DsDetailCustomerNature As DataSet
             Dim DsCountry As DataSet
