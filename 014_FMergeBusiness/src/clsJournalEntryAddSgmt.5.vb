@@ -19,9 +19,8 @@ Partial Public Class clsJournalEntryAddSgmt
             txtTotalCr.Text = 0
 
             For intCount As Integer = 0 To dgvDetails.Rows.Count - 1
-                ' The whole grid is summed only when the first cell of the first row is non-empty;
-                ' otherwise every total stays zero.
-                If (CStr(dgvDetails.Rows(0).Cells(0).Value) > "") Then
+                ' Only rows whose first cell is non-empty are summed; other rows are skipped.
+                If (CStr(dgvDetails.Rows(intCount).Cells(0).Value) > "") Then
                     If Not (dgvDetails.Rows(intCount).Cells(2).Value Is Nothing) And Not IsDBNull(dgvDetails.Rows(intCount).Cells(2).Value) Then
                         ' Text is a String, so this relies on Visual Basic converting it to a
                         ' number, adding, and storing the result back as text. The running total
