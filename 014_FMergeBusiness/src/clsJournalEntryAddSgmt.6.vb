@@ -15,7 +15,7 @@ Partial Public Class clsJournalEntryAddSgmt
     ''' Completes the selected grid row from the code stored in the selected cell's Tag. iCol 0 and
     ''' 1 are the account code and description columns, and each fills the other. iCol 7, 8 and 9
     ''' are the industry, customer location and customer assets segments. Any exception, including a
-    ''' code with no matching account row, is caught and discarded, so the grid keeps whatever was
+    ''' code with no matching account row, is caught and reported, and the grid keeps whatever was
     ''' written before the failure.
     ''' </summary>
     Public Sub gf_GetChartOfAccDescSec(ByRef dgDetailEntry As FMerge_DataGridViewEntry, ByRef iCol As Integer, Optional ByVal blClearAll As Boolean = False)
@@ -106,6 +106,7 @@ Partial Public Class clsJournalEntryAddSgmt
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -116,7 +117,7 @@ Partial Public Class clsJournalEntryAddSgmt
     ''' country. Otherwise, if the account type is in a fixed list and has the flag TRUE, it writes
     ''' the group's unallocated value. The account code is read from the selected cell's Tag, so the
     ''' selected cell must be column 0 or 1. intType must be 7, 8 or 9; any other value leaves the
-    ''' query ending in "AND ". It then fails, and the exception is swallowed, so nothing is
+    ''' query ending in "AND ". It then fails, and the exception is reported, so nothing is
     ''' written.
     ''' </summary>
     Private Sub gf_GetUnClassifiedUnallocatedSegmentSec(ByRef dgDetailEntry As FMerge_DataGridViewEntry, ByRef intType As Integer)
@@ -300,6 +301,7 @@ Partial Public Class clsJournalEntryAddSgmt
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -362,9 +364,9 @@ Partial Public Class clsJournalEntryAddSgmt
                                "SELECT Fin_IndustriesCode, Descrip AS Description FROM EntityMain GROUP BY Fin_IndustriesCode, Descrip"
 
                     Else
-                        ' DISTINCT covers only the first SELECT, and UNION ALL keeps duplicates.
-                        ' The adjustment industry therefore appears twice when the entity is also
-                        ' linked to it. The ORDER BY sorts the combined result.
+                        ' UNION removes duplicates across both SELECTs, so the adjustment industry
+                        ' appears once even when the entity is also linked to it. The ORDER BY
+                        ' sorts the combined result.
                         sSQL = "SELECT DISTINCT M_Industries.Fin_IndustriesCode, M_Industries.Description " & _
                                "FROM M_Entity_Details_Industries WITH (NOLOCK) INNER JOIN M_Industries WITH (NOLOCK) ON " & _
                                "     M_Entity_Details_Industries.Fin_IndustriesCode = M_Industries.Fin_IndustriesCode " & _
@@ -372,7 +374,7 @@ Partial Public Class clsJournalEntryAddSgmt
                                "     M_Entity_Details_Industries.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "WHERE M_Industries.GroupCode = '" & gf_QuoteSql(gCompanyCode) & "' AND " & _
                                "      M_Entity_Main.Fin_Entity_Main_Code ='" & gf_QuoteSql(cboEntity.Text("FIn_Entity_Main_Code")) & "' " & _
-                               "UNION ALL " & _
+                               "UNION " & _
                                "SELECT Fin_IndustriesCode, Description FROM M_Industries WITH (NOLOCK) " & _
                                "WHERE Fin_IndustriesCode = (SELECT AdjustmentIndustry FROM M_GroupProfile_Extra WITH (NOLOCK) " & _
                                "                            WHERE GroupCode = '" & gf_QuoteSql(gCompanyCode) & "') " & _
@@ -420,7 +422,7 @@ Partial Public Class clsJournalEntryAddSgmt
                                 "     M_Entity_Details_Country_Location.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "WHERE M_Entity_Main.Group_Code='" & gf_QuoteSql(gCompanyCode) & "' AND " & _
                                "      M_Entity_Main.Fin_Entity_Main_Code ='" & gf_QuoteSql(cboEntity.Text("FIn_Entity_Main_Code")) & "' " & _
-                               "UNION ALL " & _
+                               "UNION " & _
                                "SELECT Fin_CountryCode, Description FROM M_Country WITH (NOLOCK) " & _
                                "WHERE Fin_CountryCode = (SELECT AdjustmentCountry FROM M_GroupProfile_Extra WITH (NOLOCK) " & _
                                "                         WHERE GroupCode = '" & gf_QuoteSql(gCompanyCode) & "') " & _
@@ -464,7 +466,7 @@ Partial Public Class clsJournalEntryAddSgmt
                                "     M_Entity_Details_Country_Assets.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "WHERE M_Entity_Main.Group_Code='" & gf_QuoteSql(gCompanyCode) & "' AND " & _
                                "      M_Entity_Main.Fin_Entity_Main_Code ='" & gf_QuoteSql(cboEntity.Text("FIn_Entity_Main_Code")) & "' " & _
-                               "UNION ALL " & _
+                               "UNION " & _
                                "SELECT Fin_CountryCode, Description FROM M_Country WITH (NOLOCK) " & _
                                "WHERE Fin_CountryCode = (SELECT AdjustmentCountry FROM M_GroupProfile_Extra WITH (NOLOCK) " & _
                                "                         WHERE GroupCode = '" & gf_QuoteSql(gCompanyCode) & "') " & _
