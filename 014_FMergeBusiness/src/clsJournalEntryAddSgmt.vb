@@ -61,7 +61,7 @@ With dgvSummary.dgvData
 	' For example, "Journal No" has 10 characters, so the width is 10 × 9 = 90.
 	.Columns("JournalNo").Width = Len(.Columns("JournalNo").HeaderText) * 9
 	.Columns("FiscalPeriod").HeaderText = "Period"
-	.Columns("FiscalPeriod").Width = Len(.Columns("JournalDate").HeaderText) * 8
+	.Columns("FiscalPeriod").Width = Len(.Columns("FiscalPeriod").HeaderText) * 8
 	.Columns("Remarks").Width = Len(.Columns("Remarks").HeaderText) * 32
 	.Columns("AggregateCode").HeaderText = "Aggregate Code 2"
 	' For example, "Aggregate Code 2" has 16 characters, so the width is 16 × 7 =
@@ -176,7 +176,7 @@ Try
 Dim strWhere As String
 
 ' This clause ends with "AND " on purpose, and each Case below adds the segment
-' flag condition that completes it.
+' flag condition that completes it, or drops the trailing "AND " when none applies.
 strWhere = "WHERE M_COA_LevelFour.GroupCode = '" & gCompanyCode & "' AND       " & _
 		   "COA_LevelOne_Code NOT IN (50, 51, 52, 53, 54, 55, 56, 57, 58, 59) AND       " & _
 		   "AccountTypeCode NOT IN ('31', '32', '38.2', '62', '63', '71', '29', '30') AND "
@@ -190,6 +190,8 @@ Select Case cboSegmentType.Text("Code")
 		strWhere = strWhere & "CustomerLocation = 'True'"
 	Case "IsAssets"
 		strWhere = strWhere & "CustomerAssets = 'True'"
+	Case Else
+		strWhere = strWhere.Substring(0, strWhere.Length - 4)
 End Select
 
 With cboLevelFour
