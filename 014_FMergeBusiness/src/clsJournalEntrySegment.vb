@@ -161,7 +161,7 @@ Public Class clsJournalEntrySegment
             gf_Validate = True
             With dgvDetailsSegment.Rows(intRowIndex).Cells(intColumnIndex)
                 If .Value IsNot Nothing Then
-                    If Not (.Value = "") Then
+                    If Not (Convert.ToString(.Value) = "") Then
                         If Not (cboLookUp.Text = "") Then
                             If .Value <> cboLookUp.Text Then
                                 gf_Validate = False
@@ -189,11 +189,11 @@ Public Class clsJournalEntrySegment
                 ' Columns other than 9 to 11 are not checked, and the result stays True.
                 Select Case intColumn
                     Case 9
-                        gf_Validate(cboBusiness, dgvDetailsSegment, lblBusiness)
+                        gf_Validate = gf_Validate(cboBusiness, dgvDetailsSegment, lblBusiness)
                     Case 10
-                        gf_Validate(cboLocation, dgvDetailsSegment, lblLocation)
+                        gf_Validate = gf_Validate(cboLocation, dgvDetailsSegment, lblLocation)
                     Case 11
-                        gf_Validate(cboAssets, dgvDetailsSegment, lblAssets)
+                        gf_Validate = gf_Validate(cboAssets, dgvDetailsSegment, lblAssets)
                 End Select
             End With
 
@@ -213,16 +213,19 @@ Public Class clsJournalEntrySegment
         Dim sMessage As String
 
         sMessage = "Invalid. You just allow entering word which is same as " & lblLookUp.Text & " or leave it as blank."
+        gf_Validate = True
         If cboLookUp.Text = "" Then
             If dgvDetailsSegment.SelectedCells(0).Value IsNot Nothing Then
                 If dgvDetailsSegment.SelectedCells(0).Value.ToString.Length > 0 Then
                     dgvDetailsSegment.SelectedCells(0).ErrorText = sMessage
+                    gf_Validate = False
                 End If
             End If
         Else
-            If Not dgvDetailsSegment.SelectedCells(0).Value = "" Then
+            If Not Convert.ToString(dgvDetailsSegment.SelectedCells(0).Value) = "" Then
                 If dgvDetailsSegment.SelectedCells(0).Value <> cboLookUp.Text Then
                     dgvDetailsSegment.SelectedCells(0).ErrorText = sMessage
+                    gf_Validate = False
                 End If
             End If
         End If
