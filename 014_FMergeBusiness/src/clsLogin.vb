@@ -245,7 +245,8 @@ gf_Validate_ErrHandler:
             lDataset = clsConnection.gf_ExecuteDataset(sSQL)
 
         Catch ex As Exception
-
+            lDataset = Nothing
+            Throw
         End Try
     End Function
 
@@ -331,7 +332,9 @@ gf_Validate_ErrHandler:
             Try
                 Dim objDirSearch As System.DirectoryServices.DirectorySearcher
                 objDirSearch = New System.DirectoryServices.DirectorySearcher(objDirADEntry)
-                objDirSearch.FindOne()
+                Using objDirSearch
+                    objDirSearch.FindOne()
+                End Using
             Catch
                 Call gf_InvalidLogin()
                 gf_ValidateActiveDirectory = False
@@ -341,6 +344,9 @@ gf_Validate_ErrHandler:
         Catch ex As Exception
             gf_ValidateActiveDirectory = False
             gclsError.gf_ErrorHandler(ex)
+        Finally
+            If objDirADEntry IsNot Nothing Then objDirADEntry.Dispose()
+            If objADConnection IsNot Nothing Then objADConnection.Dispose()
         End Try
 gf_ValidateActiveDirectory_ErrHandler:
 
@@ -570,7 +576,7 @@ gf_NetworkCount_ErrHandler:
 
                 If Not ds Is Nothing Then
                     If ds.Tables(0).Rows.Count > 0 Then
-                        If FinVersion < clsExtended.IsDBStrNull(ds.Tables(0).Rows(0).Item("Fin_Version")) Then
+                        If CompareVersion(FinVersion, clsExtended.IsDBStrNull(ds.Tables(0).Rows(0).Item("Fin_Version"))) < 0 Then
                             dr = gclsError.gf_ErrorHandler("InvalidVersion", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             gf_NetworkVersion = False
                             GoTo gf_NetworkVersion_ErrorHandler
@@ -590,6 +596,22 @@ gf_NetworkCount_ErrHandler:
         End Try
 
 gf_NetworkVersion_ErrorHandler:
+    End Function
+
+    Private Function CompareVersion(ByVal sLeft As String, ByVal sRight As String) As Integer
+        Dim arrLeft As String() = If(sLeft, "").Split("."c)
+        Dim arrRight As String() = If(sRight, "").Split("."c)
+        Dim iLeft, iRight As Long
+        For i As Integer = 0 To Math.Max(arrLeft.Length, arrRight.Length) - 1
+            Dim sL As String = If(i < arrLeft.Length, arrLeft(i), "0")
+            Dim sR As String = If(i < arrRight.Length, arrRight(i), "0")
+            If Long.TryParse(sL, iLeft) AndAlso Long.TryParse(sR, iRight) Then
+                If iLeft <> iRight Then Return iLeft.CompareTo(iRight)
+            ElseIf sL <> sR Then
+                Return String.CompareOrdinal(sL, sR)
+            End If
+        Next
+        Return 0
     End Function
 
     Public Function gf_LogoutExitDeleteKey() As Boolean
