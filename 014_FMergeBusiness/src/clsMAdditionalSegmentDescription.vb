@@ -114,6 +114,7 @@ Public Class clsMAdditionalSegmentDescription
                 .WhereClause = "WHERE GroupCode='" & gCompanyCode & "'"
                 .ReturnValue = "Description"
             End With
+            gf_IntializeForm = True
         Catch ex As Exception
             ' An error is reported to the user and the grid and lookups may be only partly set
             ' up.
