@@ -196,7 +196,8 @@ Public Class clsMDCFTranxDesc
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
+            gclsError.gf_ErrorHandler(ex, True)
             Exit Function
         End Try
     End Function
@@ -218,7 +219,7 @@ Public Class clsMDCFTranxDesc
             'j Set Initiall Count into Zero
             iCountValidated = 0
 
-            gf_Validate(sFinCode, iCountValidated)
+            If Not gf_Validate(sFinCode, iCountValidated) Then Return False
 
             'j If the record is in use then it can not be deleted
             If (iCountValidated > 0) Then
@@ -268,7 +269,7 @@ Public Class clsMDCFTranxDesc
 
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_Validate = False
             Exit Function
 
