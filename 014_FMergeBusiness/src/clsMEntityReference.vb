@@ -356,6 +356,7 @@ Public Class clsMEntityReference
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
     End Function
@@ -409,6 +410,7 @@ Public Class clsMEntityReference
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
     End Function
@@ -442,8 +444,6 @@ Public Class clsMEntityReference
                 prmFinCode.Value = 0
                 sAction = "Insert"
             Else
-
-                If Not gf_DeleteDetailsRecord(sFinCode) Then Return False
 
                 sOldCode = gf_RetrieveExistingCode(sFinCode)
                 If sOldCode <> sCode Then
@@ -510,6 +510,8 @@ Public Class clsMEntityReference
                                       IIf(sFinCode = sEmpty, prmFinCodeRet, Nothing)})
 
            
+            If Not gf_DeleteDetailsRecord(sFinCode) Then Return False
+
             pf_Insert_EntityCountryAssets(dgvCountry, IIf(sFinCode = sEmpty, prmFinCodeRet.Value, sFinCode))
             pf_Insert_EntityCountryLocation(dgvRegion, IIf(sFinCode = sEmpty, prmFinCodeRet.Value, sFinCode))
             pf_Insert_Entity_Industries(dgvBusinessType, IIf(sFinCode = sEmpty, prmFinCodeRet.Value, sFinCode))
@@ -517,6 +519,8 @@ Public Class clsMEntityReference
                 pclsWSetupEntity.gf_Insert_AdvInterCo_Stock_EntityJV(IIf(sFinCode = sEmpty, prmFinCodeRet.Value, sFinCode), True)
 
             End If
+
+            gf_SaveRecord = True
 
            
         Catch ex As Exception
@@ -644,8 +648,6 @@ Public Class clsMEntityReference
             Dim sSPName As String
             sOldCode = sEmpty
 
-            If Not gf_DeleteDetailsRecord(sFinCode) Then Return False
-
             sSPName = "Finproc_M_EntityReferenceDelete"
             Dim prmGroupCode As New SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
             Dim prmFinCode As New SqlClient.SqlParameter("@Fin_EntityReference_Code", SqlDbType.Int)
@@ -659,6 +661,8 @@ Public Class clsMEntityReference
             If gf_AuditTrialInsert(sFormName, "", "", "", sOldCode, "", "", "", "", "", "", "", "", "", "Delete", False, "") = False Then
                 Return False
             End If
+
+            If Not gf_DeleteDetailsRecord(sFinCode) Then Return False
 
             gf_ExecuteStoredProcedure(CommandType.StoredProcedure, _
                                          sSPName, _
@@ -849,6 +853,7 @@ Public Class clsMEntityReference
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return
         End Try
     End Sub
