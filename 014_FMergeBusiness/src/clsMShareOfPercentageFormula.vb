@@ -410,7 +410,8 @@ Public Class clsMShareOfPercentageFormula
             indexClose = 0
             While index <= Len(s_String) - 1
                 If s_String.Substring(index, 1) = "[" Then
-                    index = index + s_String.IndexOf("]") + 1
+                    index = s_String.IndexOf("]", index) + 1
+                    If index = 0 Then Exit While
                 ElseIf Char.IsDigit(s_String.Substring(index, 1)) Then
                     ' When the digits run to the end, the For leaves indexOpen at the string
                     ' length, so the last literal is still cut whole.
@@ -706,6 +707,7 @@ Public Class clsMShareOfPercentageFormula
             ' Reached only after the audit insert succeeded. A failed audit insert ends the
             ' method before this call.
             gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strStoredProcedure, prmFinCode, prmDescription, prmGroupCode, prmEntityCode, prmInvestingCode, prmFormula, prmFormulaType, prmDirectDisplay, prmDirectDisplayGroup, prmDirectDisplayPercentage, prmPercentage, prmRelationship, prmRelationshipNA)
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
@@ -945,7 +947,7 @@ Public Class clsMShareOfPercentageFormula
                     ' in the result box.
                     sShareOfPercentage = "[" & dShareOfPercentage & "]"
                     sFormula = Replace(sFormula, "[" & sTMP & "]", sShareOfPercentage)
-                    sResult = Replace(sFormula, "[" & sTMP & "]", sShareOfPercentage)
+                    sResult = Replace(sResult, "[" & sTMP & "]", sShareOfPercentage)
                 Else
                     Dim ss As String
                     ' A non-leaf token is expanded recursively. That call also swaps "[sTMP]"
@@ -1050,9 +1052,9 @@ Public Class clsMShareOfPercentageFormula
                     d2 = gf_ExecuteStoredProcedureDataSet(CommandType.Text, strSQL, gf_CreateTextParameter("@EntityCode", sEntityCode), gf_CreateTextParameter("@InvestingCode", sInvestingCode))
                     Dim dgS As DataTable
                     dgS = d2.Tables(0)
-                    If dgS.Rows.Count > 0 Then
+                    If dgS.Rows.Count > 0 AndAlso clsExtended.IsDBNumberNull(dgS.Rows(0).Item("TotalShareIssued")) <> 0 Then
                         ' Example: 300 purchased of 1200 issued gives 300 / 1200 * 100 = 25.
-                        ' With no row, percentage stays 0.
+                        ' With no row or no shares issued, percentage stays 0.
                         percentage = clsExtended.IsDBNumberNull(dgS.Rows(0).Item("NoOfSharePurchased")) / clsExtended.IsDBNumberNull(dgS.Rows(0).Item("TotalShareIssued")) * 100
                     End If
 
@@ -1065,7 +1067,7 @@ Public Class clsMShareOfPercentageFormula
                     ' "Based" or empty formulas.
                     ss1 = gf_RetrieveFormulaLevel(ErrorProvider, iFinFormulaCode, ss, sTMP, RtxtFormula)
 
-                    Formula_V = Replace(Formula_V, "[" & sTMP & "]", ss1)
+                    Formula_V = Replace(Formula_V, "[" & sTMP & "]", "(" & ss1 & ")")
 
                 End If
             End While
@@ -1126,7 +1128,7 @@ Public Class clsMShareOfPercentageFormula
 
                     ' A code with no matching formula is replaced by an empty string. The
                     ' brackets stay.
-                    Formula_new = Replace(Formula_new, sTMP, strFormula)
+                    Formula_new = Replace(Formula_new, "[" & sTMP & "]", "[" & strFormula & "]")
                 End While
                 gf_RetrieveFormula = Formula_new
             Else
@@ -1288,9 +1290,9 @@ Public Class clsMShareOfPercentageFormula
             Else
                 indexClose = 0
             End If
-            ' Replace changes every occurrence of the description text in the result. The
+            ' Replace changes every bracketed occurrence of the description in the result. The
             ' brackets stay in place.
-            sResult = Replace(sResult, sSub, indexClose)
+            sResult = Replace(sResult, "[" & sSub & "]", "[" & indexClose & "]")
 
         Loop
         Return sResult
