@@ -138,6 +138,7 @@ Public Class clsM_FinancialYearLock
             sSql = "UPDATE M_Year SET YearLock = '" & chkYearLock.Checked & "' WHERE GroupCode = '" & Replace(gCompanyCode, "'", "''") & "' AND Fin_Year_Code = '" & Replace(sYearCode, "'", "''") & "'"
 
             gf_ExecuteDataset(sSql)
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
