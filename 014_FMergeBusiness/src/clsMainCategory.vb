@@ -273,6 +273,7 @@ Public Class clsMainCategory
                 sSQL, _
                 New SqlParameter() {myCashBookCodeParam, myCompanycodeParam, myMainCategoryCodeParam, _
                    myDescriptionParam, myLoginIDParam, IIf(sFinMainCategoryCode = "", myReturnCodeParam, Nothing)})
+            Return True
 
 
         Catch ex As Exception
