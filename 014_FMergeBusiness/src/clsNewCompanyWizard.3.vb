@@ -348,7 +348,9 @@ Partial Public Class clsNewCompanyWizard
             ParamEntityMainCode.Value = sEntityCode
             ' The entity type is found by its description text, so the row in M_EntityType must
             ' carry exactly this description. When no row matches, "0" is sent as the type code.
-            ParamEntityTypeCode.Value = pf_getEntityTypeCode("Ultimate Holding")
+            Dim sEntityTypeCode As String = pf_getEntityTypeCode("Ultimate Holding")
+            If sEntityTypeCode Is Nothing Then Return False
+            ParamEntityTypeCode.Value = sEntityTypeCode
             ParamEntityTypeLoc.Value = 0
 
             ParamShareType.Value = 0
@@ -437,7 +439,7 @@ Partial Public Class clsNewCompanyWizard
             End If
 
         Catch ex As Exception
-            pf_getEntityTypeCode = False
+            pf_getEntityTypeCode = Nothing
             gclsError.gf_ErrorHandler(ex, True)
         End Try
 
