@@ -109,6 +109,7 @@ Partial Public Class clsNewCompanyWizard
                         prmCOA_LevelTwo_Code.Value = .Rows(index).Item("COA_LevelTwo_Code")
                         prmDescription.Value = .Rows(index).Item("Description")
                         prmFinCOA_LevelOne_Code.Value = pf_getFinCOALevelOneCode(.Rows(index).Item("COA_LevelOne_Code").ToString, .Rows(index).Item("LevelOneDescription").ToString.Replace("'", "''"), sGroupCode)
+                        If prmFinCOA_LevelOne_Code.Value Is Nothing Then Return False
                         prmLoginID.Value = gLoginId
                         prmFinCOA_LevelTwo_CodeReturn.Direction = ParameterDirection.Output
 
@@ -318,7 +319,7 @@ Partial Public Class clsNewCompanyWizard
             Return sCOALevelOneCode
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
-            Return "0"
+            Return Nothing
         End Try
     End Function
 
