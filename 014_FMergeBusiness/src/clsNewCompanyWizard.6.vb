@@ -93,7 +93,7 @@ Partial Public Class clsNewCompanyWizard
                     sFinCFHeaderCode = dt.Rows(a).Item("Fin_TransactionHeaderCode")
 
                     If Not pf_CreateTransactionHeaderDetail(sFin_TransactionCode:=sFinCFHeaderCode, sReturnFinTransactionHeaderCodeReturn:=sqlParaReturn.Value) Then
-                        pf_CreateTransactionHeader = False
+                        Return False
                     End If
 
                 Next a
