@@ -90,7 +90,9 @@ Partial Public Class clsNewCompanyWizard
                     ' Detail rows are copied only when the header insert reports affected rows.
                     ' The new header id from the output parameter replaces the template header id
                     ' passed alongside it, so the copied formula lines attach to the new report.
-                    pf_RatioDetail(prmToFin_RatioReportReturn.Value, dtRatioReport.Rows(i).Item("Fin_RatioReport"))
+                    If Not pf_RatioDetail(prmToFin_RatioReportReturn.Value, dtRatioReport.Rows(i).Item("Fin_RatioReport")) Then
+                        pf_RatioMain = False
+                    End If
                 End If
             Next
         Catch ex As Exception
