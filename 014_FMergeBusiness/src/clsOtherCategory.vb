@@ -258,6 +258,7 @@ Public Class clsOtherCategory
             ' The final argument is the output parameter on insert and Nothing on update.
             gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSPName, prmFinOtherCategoryCode, prmGroupCode, prmOtherCategoryCode, prmDescription, prmTransType, _
                                     IIf(sFinOtherCategoryCode = "", prmFin_OtherCategoryCodeReturn, Nothing))
+            gf_SaveRecord = True
 
 
         Catch ex As Exception
@@ -320,6 +321,7 @@ Public Class clsOtherCategory
             End If
 
             gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSPName, prmFinOtherCategoryCode)
+            gf_DeleteRecord = True
 
         Catch ex As Exception
             gf_DeleteRecord = False
