@@ -264,6 +264,8 @@ Public Class clsOtherSubCategory
                 .ReturnValue = "Description"
             End With
 
+            Return True
+
         Catch exp As Exception
             gclsError.gf_ErrorHandler(exp, True)
         End Try
@@ -699,6 +701,7 @@ Public Class clsOtherSubCategory
                     Exit Function
                 End If
                 gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strStoredProcedure, prmFinOtherSubCategoryCode)
+                gf_DeleteRecord = True
             End If
 
         Catch exp As Exception
