@@ -588,6 +588,7 @@ Public Class clsProfitLoss
 
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -679,6 +680,7 @@ Public Class clsProfitLoss
 
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -809,6 +811,7 @@ Public Class clsProfitLoss
 
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -2201,7 +2204,12 @@ Public Class clsProfitLoss
                     ' ApplicationClass starts a separate Excel instance. It is kept hidden while
                     ' the sheets are changed.
                     objExcel = New Microsoft.Office.Interop.Excel.ApplicationClass
-                    objWorkBook = objExcel.Workbooks.Open(sLocation & "\" & sFileName & ".xls")
+                    Try
+                        objWorkBook = objExcel.Workbooks.Open(sLocation & "\" & sFileName & ".xls")
+                    Catch
+                        clsExtended.gf_KillExcelProcess(objExcel, objWorkBook)
+                        Throw
+                    End Try
                     objExcel.Visible = False
 
                     Try
@@ -2449,6 +2457,7 @@ Public Class clsProfitLoss
             End If
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -2533,7 +2542,12 @@ Public Class clsProfitLoss
                     End If
 
                     objExcel = New Microsoft.Office.Interop.Excel.ApplicationClass
-                    objWorkBook = objExcel.Workbooks.Open(sLocation & "\" & sFileName & ".xls")
+                    Try
+                        objWorkBook = objExcel.Workbooks.Open(sLocation & "\" & sFileName & ".xls")
+                    Catch
+                        clsExtended.gf_KillExcelProcess(objExcel, objWorkBook)
+                        Throw
+                    End Try
                     objExcel.Visible = False
 
                     Try
@@ -2572,6 +2586,7 @@ Public Class clsProfitLoss
                 End If
             End If
 
+            gf_LoadSegmentErrorReport = True
         Catch ex As Exception
             If ex.GetType.ToString = "System.IO.IOException" Then
                 Dim sError As String
@@ -2834,6 +2849,7 @@ Public Class clsProfitLoss
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, ds, sReportTitle, strDSname, strRptFileName, sGroupName, sYear))
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
