@@ -233,7 +233,7 @@ Public Class clsProofOfAssociate
             clsData.ShowForm(Me.gclsReport.gf_ExecuteReport(True, Rpt_Container, dsData, strReportTitle, strTableName, strReportName, strSubTitleName, pgTransactionYearType & " " & cboFromPeriod.Text))
 
         Catch ex As Exception
-
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 #End Region
