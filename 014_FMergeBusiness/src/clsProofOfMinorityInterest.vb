@@ -131,7 +131,7 @@ Public Class clsProofOfMinorityInterest
 
             clsData.ShowForm(Me.gclsReport.gf_ExecuteReport(True, Rpt_Container, dsData, strReportTitle, strTableName, strReportName, gCompanyName, pgTransactionYearType & " " & cboFromPeriod.Text))
         Catch ex As Exception
-
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
