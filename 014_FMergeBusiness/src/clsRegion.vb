@@ -311,6 +311,7 @@ Public Class clsRegion
                     gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSQLCmd, sqlParam_FinCode, sqlParam_FinCountryCode)
                 End If
             Next
+            gf_SaveRecord = True
             Exit Function
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -492,7 +493,8 @@ Public Class clsRegion
 
             Return gf_Validate
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_Validate = False
             Exit Function
         End Try
     End Function
