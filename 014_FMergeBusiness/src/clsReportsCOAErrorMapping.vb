@@ -173,8 +173,8 @@ Public Class clsReportsCOAErrorMapping
                     .Refresh()
 
                     ' These names must exist in the Finproc_M_Entity_MainSelect result. A missing
-                    ' one throws, and the rest of the grid setup is then skipped by the empty
-                    ' Catch.
+                    ' one throws, and the rest of the grid setup is then skipped by the Catch,
+                    ' which reports the error.
                     .Columns("Fin_Entity_Main_Code").Visible = False
                     .Columns("Group_Code").Visible = False
                     .Columns("GroupName").Visible = False
@@ -231,7 +231,10 @@ Public Class clsReportsCOAErrorMapping
 
             End With
 
+            Return True
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
@@ -309,7 +312,7 @@ Public Class clsReportsCOAErrorMapping
             End If
 
             If lsToPeriodStartDate = "" Then
-                ErrorProvider.SetError(cboFromPeriod, clsError.resourcesError.GetString("InvalidPeriod"))
+                ErrorProvider.SetError(cboToPeriod, clsError.resourcesError.GetString("InvalidPeriod"))
                 Return False
             End If
 
@@ -411,6 +414,7 @@ Public Class clsReportsCOAErrorMapping
                                       SqlClient.SqlParameter() _
                                       {lParam_GroupId, lParam_EntityCode, lParam_FromPeriodCode, lParamToPeriodCode, lParam_IgnoreTBZeroAmt, lParam_VerifyTBDesc})
 
+            Return True
         Catch ex As Exception
             Return False
         End Try
@@ -491,10 +495,13 @@ Public Class clsReportsCOAErrorMapping
 
             Catch ex As Exception
                 clsExtended.gf_KillExcelProcess(ObjExcel, objWorkBook)
+                Throw
             End Try
 
             '=> Save Excel file
-            gf_SaveExcelFile(ObjExcel, objsheet, objWorkBook, sLocation, sFileName)
+            If Not gf_SaveExcelFile(ObjExcel, objsheet, objWorkBook, sLocation, sFileName) Then
+                Return False
+            End If
 
             ' blnContinue is handed back unchanged, so the caller's own flag decides whether
             ' processing goes on.
