@@ -177,7 +177,7 @@ Inherits clsData
             End If
 
         Catch ex As Exception
-            'Do Nothing
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region
