@@ -85,7 +85,7 @@ Public Class clsRptAuditTrialGroupFile
             End If
 
         Catch ex As Exception
-            'Do Nothing
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
