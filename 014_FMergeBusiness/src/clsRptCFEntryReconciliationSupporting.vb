@@ -554,6 +554,7 @@ Public Class clsRptCFEntryReconciliationSupporting
             ' Also closes Excel on failure, so a half-edited workbook does not leave an Excel
             ' instance running.
             clsExtended.gf_KillExcelProcess(objExcel, objWorkbook)
+            gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
         End Try
     End Function
 
