@@ -147,7 +147,7 @@ Public Class clsRptCFForexSupporting : Inherits clsData
             ' The list is handed back to the caller and later passed as @FinCOACode.
             sFinCOACode = pf_GetInClause(lDataSet, "Fin_COA_Code")
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -300,6 +300,7 @@ Public Class clsRptCFForexSupporting : Inherits clsData
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -353,7 +354,7 @@ Public Class clsRptCFForexSupporting : Inherits clsData
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -462,6 +463,7 @@ Public Class clsRptCFForexSupporting : Inherits clsData
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 End Class
