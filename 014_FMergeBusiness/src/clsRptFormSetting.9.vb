@@ -137,7 +137,7 @@ Partial Public Class clsRptFormSetting
 
             With oDt
 
-                For i = 1 To 9
+                For i = 1 To 4
                     .Rows.Add()
                     iCount = .Rows.Count - 1
                     .Rows(iCount).Item("IsNetwork") = clsData.bIsNetwork
