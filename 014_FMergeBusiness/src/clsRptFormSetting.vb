@@ -27,10 +27,10 @@ Partial Public Class clsRptFormSetting
             ' If the file exists, its tables are loaded as they are. Otherwise both tables are
             ' built empty and written at once, so later starts read the file.
             If System.IO.File.Exists(sRptDSPath) Then
-                Dim fsReadXml As New System.IO.FileStream(sRptDSPath, System.IO.FileMode.Open)
+                Using fsReadXml As New System.IO.FileStream(sRptDSPath, System.IO.FileMode.Open)
 
-                lDSRptSetting.ReadXml(fsReadXml)
-                fsReadXml.Close()
+                    lDSRptSetting.ReadXml(fsReadXml)
+                End Using
             Else
                 Dim dtblMain As New DataTable
                 Dim dtblDetailed As New DataTable
@@ -64,8 +64,9 @@ Partial Public Class clsRptFormSetting
 
             End If
 
+            Return True
         Catch ex As Exception
-
+            Return False
         End Try
 
     End Function
@@ -511,7 +512,7 @@ Partial Public Class clsRptFormSetting
 
                 ' Rows are appended in case order with the form keys set first, and this writes
                 ' only to the table in memory.
-                For iCount = 1 To 5
+                For iCount = 1 To 3
                     .Rows.Add()
                     iOuterLoop = .Rows.Count - 1
                     .Rows(iOuterLoop)("IsNetwork") = bIsNetwork
