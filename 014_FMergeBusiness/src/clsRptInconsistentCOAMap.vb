@@ -362,7 +362,7 @@ Public Class clsRptInconsistentCOAMap
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, dsReportData, strReportObjectName, strReportDSName, strReportPath, strGroupName, strAccountMapping))
 
         Catch ex As Exception
-            'Do nothing
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
 
