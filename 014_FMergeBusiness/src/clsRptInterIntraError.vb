@@ -156,6 +156,8 @@ Public Class clsRptInterIntraError : Inherits clsData
 
                     ' Saved before the prompt, so an opened file already has the formatting.
                     oWorkBook.Save()
+                    oWorkBook.Close(False)
+                    oWorkBook = Nothing
 
                     'Purpose : Confirm to open file
                     Dim button As Microsoft.VisualBasic.MsgBoxResult
@@ -191,6 +193,15 @@ Public Class clsRptInterIntraError : Inherits clsData
             End If
             gclsError.gf_ErrorHandler(sMessage, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
 
+        Finally
+            Try
+                If oWorkBook IsNot Nothing Then
+                    oWorkBook.Close(False)
+                End If
+                oExcelApplication.Quit()
+            Catch
+            End Try
+            ReleaseComObject(oExcelApplication)
         End Try
 
     End Sub
