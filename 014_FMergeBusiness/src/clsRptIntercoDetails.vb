@@ -127,6 +127,8 @@ Public Class clsRptIntercoDetails
             ' Shows the group's year type next to the period lookup.
             lblFromPeriod.Text = pgTransactionYearType
 
+            Return True
+
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -246,6 +248,7 @@ Public Class clsRptIntercoDetails
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -370,6 +373,7 @@ Public Class clsRptIntercoDetails
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -391,7 +395,7 @@ Public Class clsRptIntercoDetails
             ' Splits the lookup code into number and origin. "12|Yes" sends entity 12 with
             ' BookEntityIsReference True. Any suffix other than "No" counts as a reference entity.
             Dim arrEntity() As String = Split(Trim(cboEntity.Text("Fin_Entity_Main_Code")), "|")
-            If arrEntity.Length > 0 Then
+            If arrEntity.Length > 1 Then
                 paramEntity.Value = arrEntity(0)
                 If arrEntity(1) = "No" Then
                     paramBookEntityIsReference.Value = False
