@@ -164,6 +164,7 @@ Public Class clsRptIntercoMatrix
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
