@@ -180,6 +180,7 @@ Public Class clsRptInvestmentShareholdingHistory : Inherits FMergeBusiness.clsDa
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 End Class
