@@ -447,7 +447,7 @@ Public Class clsRptJournalTransaction_BYCOA
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, dstReports, spamReportId, spamReportSource, spamReportLayout, EntityName, spamReportTitle))
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
