@@ -44,7 +44,7 @@ Public Class clsRptJrSegmentValidation : Inherits clsData
         Dim sTitle As String
         Dim iCount As Integer
         Dim dsJournal As DataSet
-        Dim exApp As New Excel.Application
+        Dim exApp As Excel.Application = Nothing
         Dim exBook As Excel.Workbook
         Dim exSheet As Excel.Worksheet
         Dim sDataSetName As String
@@ -118,6 +118,7 @@ Public Class clsRptJrSegmentValidation : Inherits clsData
                     gclsReport.gf_ExecuteExcel2ReportPara(RptView, dsJournal, sReportName, sDataSetName, sReportFileName, sExportFileName, sTitle, "", sLocation)
 
                     'read excel file
+                    exApp = New Excel.Application
                     exBook = exApp.Workbooks.Open(sLocation & "\" & sExportFileName & ".xls")
                     '------ Rename Sheet name into report name ------
                     exSheet = exBook.Sheets("Rpt_JrSegmentValidation")
@@ -135,6 +136,8 @@ Public Class clsRptJrSegmentValidation : Inherits clsData
                         Next sheet
                     Catch ex As Exception
                         clsExtended.gf_KillExcelProcess(exApp, exBook)
+                        exApp = Nothing
+                        Throw
                     End Try
 
                     ' Select the sheet and A1 first so the freeze applies to this sheet and
@@ -155,6 +158,7 @@ Public Class clsRptJrSegmentValidation : Inherits clsData
                     exBook.Save()
                     'kill the current process which running
                     clsExtended.gf_KillExcelProcess(exApp, exBook)
+                    exApp = Nothing
 
                     ' The prompt comes only after Excel has been released, so the file is not
                     ' held open when the user chooses to open it.
@@ -172,6 +176,10 @@ Public Class clsRptJrSegmentValidation : Inherits clsData
                 gclsError.gf_ErrorHandler(clsError.resourcesError.GetString("NoErrorFound"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
             End If
         Catch ex As Exception
+            If exApp IsNot Nothing Then
+                exApp.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(exApp, exBook)
+            End If
             Dim sMessage As String
             sMessage = ex.Message
             ' A locked export file, such as a previous report still open in Excel, gets a
