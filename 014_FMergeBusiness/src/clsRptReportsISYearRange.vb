@@ -157,6 +157,7 @@ Public Class clsRptReportsISYearRange
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -249,6 +250,7 @@ Public Class clsRptReportsISYearRange
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -658,6 +660,7 @@ Public Class clsRptReportsISYearRange
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, dstTemp, Heading, sDataset, sRptFile, sGrouptitle, strSubTitle))
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -789,6 +792,7 @@ Public Class clsRptReportsISYearRange
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, dstTemp, Heading, sDataset, sRptFile, sGrouptitle, strSubTitle))
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
