@@ -262,7 +262,7 @@ Public Class clsRptReportsTBRawDataCompare
             ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dstData, strReportTitle, strDataSetName, strReportPath, cboEntity.Text, ""))
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -319,7 +319,7 @@ Public Class clsRptReportsTBRawDataCompare
             ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dstData, strReportTitle, strDataSetName, strReportPath, cboEntity.Text, ""))
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
