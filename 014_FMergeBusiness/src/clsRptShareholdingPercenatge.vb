@@ -110,7 +110,7 @@ Public Class clsRptShareholdingPercenatge
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
