@@ -341,6 +341,8 @@ Public Class clsRptSysDataError
                 strMessage = "The process cannot access to the Excel file because it is already open"
             End If
             gclsError.gf_ErrorHandler(strMessage, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
+        Finally
+            gf_KillExcelProcess(xlApp, xlBook)
         End Try
 
     End Sub
