@@ -106,7 +106,8 @@ Public Class clsRptTBRawData
                 Exit Try
             End If
         Catch ex As Exception
-
+            blnResult = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
         Return blnResult
@@ -133,7 +134,7 @@ Public Class clsRptTBRawData
             End With
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
     ''' <summary>
@@ -217,7 +218,7 @@ Public Class clsRptTBRawData
             dss = gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_TBRawData", prmGroup, prmEntity, prmFromPeriod, prmToPeriod, prmLevel, prmRegister)
             ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dss, sReportName, sDataset, sRPTFile, cboEntity.Text, ""))
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     Public Sub gf_ProcessOBTBReport(ByRef MdiMain As System.Windows.Forms.Form, ByRef Rpt_Container As Rpt_Container, ByRef cboEntity As FMerge_LookUp, _
@@ -248,7 +249,7 @@ Public Class clsRptTBRawData
             dss = gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_OBTBRawData", prmGroup, prmEntity, prmLevel, prmRegister)
             ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dss, sReportName, sDataset, sRPTFile, cboEntity.Text, ""))
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
