@@ -429,6 +429,7 @@ Public Class clsRpt_JournalListingBYCOA
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, dsRptData, sReportTitle, sDatasetName, sReportFile, sUserName, sReportType))
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -468,9 +469,8 @@ Public Class clsRpt_JournalListingBYCOA
 
             sHeader = ""
 
-            ' dsRptData is filled through the ByRef argument. If the helper leaves it as Nothing,
-            ' reading Tables throws into the outer Catch, which shows a message only for
-            ' IOException.
+            ' dsRptData is filled through the ByRef argument. If the helper fails, its error
+            ' reaches the outer Catch.
             gf_ProcessEquityRateRptData(cboFromYear, cboToYear, cboFromPeriod, cboToPeriod, cboEntity, cboType, dsRptData)
             sUserName = GroupName
 
@@ -478,10 +478,13 @@ Public Class clsRpt_JournalListingBYCOA
             If dsRptData.Tables.Count > 0 Then
                 If dsRptData.Tables(0).Rows.Count > 0 Then
 
-                    ' The export is written only when the folder exists, but the Open below runs
-                    ' either way and throws if the file is not there.
+                    ' The export is written only when the folder exists; otherwise a message is
+                    ' shown and nothing is opened.
                     If clsExtended.CheckFolderExists(sLocation) Then
                         gclsReport.gf_ExportExcel(Report, dsRptData, sReportTitle, sDatasetName, sReportFile, sUserName, sHeader, sLocation, sFileName)
+                    Else
+                        gclsError.gf_ErrorHandler("locationNotExists", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        Exit Sub
                     End If
 
                     xls = New Excel.ApplicationClass
@@ -529,8 +532,8 @@ Public Class clsRpt_JournalListingBYCOA
             End If
 
         Catch ex As Exception
-            ' The match is on the exact type name, so exception types derived from IOException are
-            ' not reported.
+            ' The match is on the exact type name, so exception types derived from IOException go
+            ' to the general handler.
             If ex.GetType.ToString = "System.IO.IOException" Then
                 Dim sMsg As String = ex.Message
 
@@ -540,6 +543,8 @@ Public Class clsRpt_JournalListingBYCOA
                     sMsg = "The process cannot access to the Excel file because it is already open"
                 End If
                 gclsError.gf_ErrorHandler(sMsg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
+            Else
+                gclsError.gf_ErrorHandler(ex, True)
             End If
         End Try
     End Sub
@@ -579,6 +584,7 @@ Public Class clsRpt_JournalListingBYCOA
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, dsRptData, sReportTitle, sDatasetName, sReportFile, sUserName, sHeader))
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -662,6 +668,7 @@ Public Class clsRpt_JournalListingBYCOA
             inDataset = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_EquityMovRateListing", spParam)
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
