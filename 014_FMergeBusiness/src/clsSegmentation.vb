@@ -116,7 +116,7 @@ Public Class clsSegmentation
                                 dgvSegmentation.Rows.Add()
                             End If
                             dgvSegmentation.Rows(iCnt).Cells("Fin_SegmentationCode").Value = dtSegmentation.Rows(iCnt)("Fin_SegmentationCode")
-                            dgvSegmentation.Rows(iCnt).Cells("Fin_SegmentationCode").Value = dtSegmentation.Rows(iCnt)("Fin_SegmentationCode")
+                            dgvSegmentation.Rows(iCnt).Cells("Fin_AccountTypeCode").Value = dtSegmentation.Rows(iCnt)("Fin_AccountTypeCode")
                             dgvSegmentation.Rows(iCnt).Cells("AccountTypeCode").Value = dtSegmentation.Rows(iCnt)("AccountTypeCode")
                             dgvSegmentation.Rows(iCnt).Cells("Description").Value = dtSegmentation.Rows(iCnt)("Description")
                             dgvSegmentation.Rows(iCnt).Cells("BusinessSegment").Value = dtSegmentation.Rows(iCnt)("BusinessSegment")
@@ -178,6 +178,8 @@ Public Class clsSegmentation
             With dgvSegmentation
                 For iCnt As Integer = 0 To .Rows.Count - 1
                     With .Rows(iCnt)
+                        ' A row without a segmentation code (the empty new row) has nothing to update.
+                        If .Cells("Fin_SegmentationCode").Value Is Nothing OrElse IsDBNull(.Cells("Fin_SegmentationCode").Value) Then Continue For
                         ' The same four parameter objects are reused for every row, and only their
                         ' values change per call.
                         pSegCode.Value = .Cells("Fin_SegmentationCode").Value
