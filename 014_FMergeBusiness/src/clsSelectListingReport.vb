@@ -120,7 +120,7 @@ Public Class clsSelectListingReport
 
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -683,14 +683,14 @@ Public Class clsSelectListingReport
         ' otherwise column 0 is hidden. In both cases column 1 is headed "Code" when the grid has
         ' more than three columns.
         If SparameterHideColumnArray.Count <= 2 Then
-            With sender.dgvLookUp
+            With CType(sender, FMerge_LookUpDGV).dgvLookUp
                 .Columns(SparameterHideColumn).Visible = False
                 If .columns.count > 3 Then
                     .Columns(1).HeaderText = "Code"
                 End If
             End With
         Else
-            With sender.dgvLookUp
+            With CType(sender, FMerge_LookUpDGV).dgvLookUp
                 .Columns(0).Visible = False
                 If .columns.count > 3 Then
                     .Columns(1).HeaderText = "Code"
@@ -735,7 +735,7 @@ Public Class clsSelectListingReport
 
     ''' <summary>
     ''' Opens a report from a DataSet the caller already filled, without running a procedure. Errors
-    ''' are swallowed.
+    ''' go to the error handler.
     ''' </summary>
     Public Sub gf_DirectReport(ByRef strReportName As String, ByVal strEmbeddedName As String, ByRef inData As DataSet, ByRef Rpt_Container As MelbeTor.Rpt_Container, Optional ByRef sPeriod As String = "")
         Try
@@ -751,7 +751,7 @@ Public Class clsSelectListingReport
 
             ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, outdata, ReportName, Tempdataset, EmbeddedName, gCompanyName, sPeriod))
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
