@@ -142,6 +142,7 @@ Public Class clsSubCategory
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
 
     End Function
@@ -204,6 +205,7 @@ Public Class clsSubCategory
             gf_Validate = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
 
     End Function
@@ -447,6 +449,7 @@ Public Class clsSubCategory
                                                          sParam_ShowOnCashFlow, _
                                                          sParam_LoginId, _
                                                          IIf(sFinSubCategoryCode = "", sParam_Fin_SubCategoryCodeReturn, Nothing))
+            gf_SaveRecord = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -515,6 +518,7 @@ Public Class clsSubCategory
             End If
 
             Call clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sProcedureName, sParam_FinSubCategoryCode)
+            gf_DeleteRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -822,7 +826,10 @@ Public Class clsSubCategory
                 Return False
             End If
             ' "M_SubCategory" is the form name recorded in the audit trail for batch deletes.
-            gf_DeleteRecord(sFinSubCategoryCode, "M_SubCategory")
+            If Not gf_DeleteRecord(sFinSubCategoryCode, "M_SubCategory") Then
+                clsConnection.gf_RollbackTrans()
+                Return False
+            End If
 
             clsConnection.gf_CommitTrans()
             'Set progress to complete
@@ -832,6 +839,7 @@ Public Class clsSubCategory
                 .Cells("Progress").Value = 100
                 Application.DoEvents()
             End With
+            Return True
 
         Catch ex As Exception
             ' Any failure undoes this row's delete before the error is reported.
