@@ -128,6 +128,7 @@ Public Class clsTransactionHeader : Inherits clsData
             gf_Validate = gf_Validate
 
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
@@ -147,7 +148,7 @@ Public Class clsTransactionHeader : Inherits clsData
         Dim strValue As String
         Try
             gf_Validate = True
-            ErrorProvider.Clear()
+            ErrorProvider.SetError(txtObj, "")
 
             strValue = CType(txtObj, TextBox).Text
 
@@ -214,6 +215,7 @@ Public Class clsTransactionHeader : Inherits clsData
             End If
             gf_Validate = gf_Validate
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
@@ -440,6 +442,7 @@ Public Class clsTransactionHeader : Inherits clsData
             If clsExtended.gf_AuditTrialInsert(sFormName, "", "", "", sqlCodeParam.Value, _
                                        "", "", "", "", "", "", "", "", _
                                        sAuditDesc, sProcessDesc, False, "") = False Then
+                clsConnection.gf_RollbackTrans()
                 gf_SaveRecord = False
                 Exit Function
             End If
@@ -560,6 +563,7 @@ Public Class clsTransactionHeader : Inherits clsData
 
                 clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strStoreName, _
                 New SqlClient.SqlParameter() {sqlParam})
+                gf_DeleteRecord = True
             End If
             Exit Function
 ExitFunction:
@@ -908,7 +912,12 @@ ExitFunction:
 
             ' The audit row for a batch delete is recorded under the form name
             ' "M_TransactionHeader".
-            Call gf_DeleteRecord(strCode, "M_TransactionHeader")
+            If gf_DeleteRecord(strCode, "M_TransactionHeader") = False Then
+                clsConnection.gf_RollbackTrans()
+                clsConnection.gf_BeginTrans()
+                gf_DeleteRecord = False
+                Exit Function
+            End If
 
             clsConnection.gf_CommitTrans()
 
