@@ -54,7 +54,7 @@ Public Class clsTrxAdditionalSegmentation
                 .Columns.Insert(0, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns.Item(0).HeaderText = "Item Code"
                 .Columns.Item(0).Tag = "Fin_SegmentInfoTranDescCode" 'COnditional Key
-                .Columns.Item(0).Width = Len(.Columns.Item(0).HeaderText)
+                .Columns.Item(0).Width = Len(.Columns.Item(0).HeaderText) * 10
 
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns.Item(1).HeaderText = "Description"
@@ -319,7 +319,7 @@ Public Class clsTrxAdditionalSegmentation
                     With .Rows(irow)
 
                         'Business Segment
-                        If Not clsExtended.IsDBNumberNothing(.Cells(0).Tag) = 0 Then
+                        If Not clsExtended.IsDBNumberNothing(.Cells(0).Tag) = 0 AndAlso .Cells.Count > 7 Then
                             If gf_CheckDSUncUna(dsSegInfo, .Cells(0).Tag, 5, True) Then
                                 'Business Segment UnClified & Allocated
                                 If Not clsExtended.IsDBNumberNothing(.Cells(5).Tag) > 0 Then
@@ -759,6 +759,7 @@ Public Class clsTrxAdditionalSegmentation
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             pf_SaveDetail = False
             Exit Function
         End Try
@@ -1213,7 +1214,7 @@ Public Class clsTrxAdditionalSegmentation
                        "WHERE M_SegmentInfo_TranDesc.GroupCode = '" & gCompanyCode & "' AND " & _
                        "      Fin_SegmentInfoTranDescCode = '" & sFinTransCode & "' AND " & _
                        "      M_SegmentInfo_TranDesc.Fin_AccountTypeCode IS NOT NULL AND " & _
-                       "      AccountTypeCode IN ('31', '32', '38.2', '62', '63', '71') AND "
+                       "      AccountTypeCode IN ('31', '32', '38.2', '62', '63', '71', '29', '30') AND "
 
                 Select Case intClickColumn
                     Case 5
@@ -1660,6 +1661,7 @@ Public Class clsTrxAdditionalSegmentation
 
             dgDetails.Rows(iRowIndex).Cells(3).Value = clsExtended.IsDBNumberNull(clsForexRate.Text).ToString("N13")
             dgDetails.Rows(iRowIndex).Cells(3).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(dgDetails.Rows(iRowIndex).Cells(3).Value)
+            Return True
 
 
         Catch ex As Exception
