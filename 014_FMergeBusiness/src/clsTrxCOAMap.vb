@@ -222,7 +222,7 @@ Public Class clsTrxCOAMap
 
     ''' <summary>
     ''' Checks the rate and the mapping rules. Returns False on any failed check, and also on an
-    ''' exception, since it is caught without a result being set.
+    ''' exception, since the catch sets the result to False.
     ''' </summary>
     Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtCurRate As FMerge_NumberBox, ByRef dgvCOAMapResult As FMerge_DataGridViewEntry) As Boolean
         Try
@@ -234,7 +234,7 @@ Public Class clsTrxCOAMap
             gf_Validate = True
             ' A rate of zero or below marks the field, but the grid checks still run so every
             ' error shows in one pass.
-            If txtCurRate.Text <= 0 Then
+            If IsDBNumberNull(txtCurRate.Text) <= 0 Then
                 ErrorProvider.SetError(txtCurRate, resourcesError.GetString("InvalidForex"))
                 gf_Validate = False
             End If
@@ -280,7 +280,8 @@ Public Class clsTrxCOAMap
                 Exit Function
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_Validate = False
         End Try
     End Function
 
@@ -334,6 +335,7 @@ Public Class clsTrxCOAMap
                 gf_ExecuteDataset(strSQL)
             End If
             gf_CommitTrans()
+            gf_DeleteRow = True
         Catch ex As Exception
             gf_RollbackTrans()
             gclsError.gf_ErrorHandler(ex, True)
@@ -416,7 +418,7 @@ Public Class clsTrxCOAMap
             Return True
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 End Class
