@@ -196,8 +196,8 @@ Public Class clsTrxDisSegAssets
                     With .Tables(0)
                         If .Rows.Count > 0 Then
 
-                            dgvDetails.Rows(iRowIndex).Cells("Debit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportDebit")), False)
-                            dgvDetails.Rows(iRowIndex).Cells("Credit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportCredit")), False)
+                            dgvDetails.Rows(iRowIndex).Cells("Debit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportDebit")))
+                            dgvDetails.Rows(iRowIndex).Cells("Credit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportCredit")))
                         Else
                             dgvDetails.Rows(iRowIndex).Cells("Debit").Value = 0
                             dgvDetails.Rows(iRowIndex).Cells("Credit").Value = 0
