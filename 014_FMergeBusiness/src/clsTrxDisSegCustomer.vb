@@ -169,6 +169,7 @@ Public Class clsTrxDisSegCustomer
             End With
             txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text), False)
             txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text), False)
+            RetrieveCountry = dsData
         Catch ex As Exception
             RetrieveCountry = Nothing
             gclsError.gf_ErrorHandler(ex, True)
@@ -218,6 +219,7 @@ Public Class clsTrxDisSegCustomer
     Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef sImportRate As String) As Boolean
         Try
             SaveImportRecord(sImportCode, dgvDetails, sImportRate)
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
