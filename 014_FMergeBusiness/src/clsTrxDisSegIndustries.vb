@@ -180,8 +180,8 @@ Public Class clsTrxDisSegIndustries
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            dgvDetails.Rows(iRowIndex).Cells("Debit").Value = FormatNumber(IsDBNumberNull(.Rows(0)("ImportDebit")), False)
-                            dgvDetails.Rows(iRowIndex).Cells("Credit").Value = FormatNumber(IsDBNumberNull(.Rows(0)("ImportCredit")), False)
+                            dgvDetails.Rows(iRowIndex).Cells("Debit").Value = FormatNumber(IsDBNumberNull(.Rows(0)("ImportDebit")))
+                            dgvDetails.Rows(iRowIndex).Cells("Credit").Value = FormatNumber(IsDBNumberNull(.Rows(0)("ImportCredit")))
                         Else
                             dgvDetails.Rows(iRowIndex).Cells("Debit").Value = 0
                             dgvDetails.Rows(iRowIndex).Cells("Credit").Value = 0
@@ -200,6 +200,7 @@ Public Class clsTrxDisSegIndustries
     Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef sImportRate As String) As Boolean
         Try
             SaveImportRecord(sImportCode, dgvDetails, sImportRate)
+            gf_SaveRecord = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
