@@ -238,11 +238,12 @@ Public Class clsTrxEntityTotalShareIssued
             dgvSummary.dgvData.Columns("TotalShareIssued").Width = 150
             dgvSummary.dgvData.Columns("Date").Width = 90
 
-            ' The whole cell template is replaced so that every cell in the share column picks up
-            ' the decimal format.
+            ' The cell template and the column default style both carry the decimal format, so
+            ' every cell in the share column picks it up.
             dgvText = New System.Windows.Forms.DataGridViewTextBoxCell
             dgvText.Style.Format = FinmergeDecimalFormat
             dgvSummary.dgvData.Columns("TotalShareIssued").CellTemplate = dgvText
+            dgvSummary.dgvData.Columns("TotalShareIssued").DefaultCellStyle.Format = FinmergeDecimalFormat
             dgvSummary.dgvData.Columns("TotalShareIssued").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 
             ' Set Law Data From Look UP 
@@ -481,6 +482,7 @@ Public Class clsTrxEntityTotalShareIssued
 
                 clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strStoreProc, spFinCode, spFinEntityMainCode, spTotalShareIssued, spTrxDate, spLoginId)
             End If
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
