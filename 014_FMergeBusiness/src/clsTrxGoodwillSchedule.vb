@@ -62,7 +62,7 @@ Public Class clsTrxGoodwillSchedule : Inherits clsData
                 ' through the same key field (gf_DatagridLookupColumn passes
                 ' Columns(ClickColumn).Tag).
                 .Columns(0).Tag = "Fin_COA_Code"
-                .Columns(0).Width = Len(.Columns(0).HeaderText)
+                .Columns(0).Width = Len(.Columns(0).HeaderText) * 26
 
 
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
@@ -485,7 +485,7 @@ Public Class clsTrxGoodwillSchedule : Inherits clsData
 #Region "PrivateSub"
 
     Public Sub gf_TotalDebitCredit(ByRef dgDetail As FMerge_DataGridViewEntry, ByRef txtGoodwill As FMerge_NumberBox, ByRef txtInvestment As FMerge_NumberBox)
-        Dim iDetailDC As Integer
+        Dim iDetailDC As Decimal
 
         Dim iCount As Integer
         Try
@@ -493,7 +493,7 @@ Public Class clsTrxGoodwillSchedule : Inherits clsData
             txtGoodwill.Text = 0
             With dgDetail
                 For iCount = 0 To .Rows.Count - 1 Step 1
-                    If .Rows(0).Cells(0).Value > "" Then
+                    If .Rows(iCount).Cells(0).Value > "" Then
                         If Not .Rows(iCount).Cells(8).Value Is Nothing And Not IsDBNull(.Rows(iCount).Cells(8).Value) Then
 
                             iDetailDC += IsDBNumberNull(.Rows(iCount).Cells(8).Value)
