@@ -81,7 +81,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                 Else
                     dgResult.Rows(iRows).Cells("Amount").Value = 0
                 End If
-                dgResult.Rows(iRows).Cells("Rate").Value = Format(CDbl(dgResult.Rows(iRows).Cells("Rate").Value), FinmergeExRateDecimalFormat)
+                dgResult.Rows(iRows).Cells("Rate").Value = Format(IsDBNumberNull(dgResult.Rows(iRows).Cells("Rate").Value), FinmergeExRateDecimalFormat)
 
             Case "W_MinorityInterestForexExchangeReserve"
                 ' With MIExchange, Amount = TB_Amount * Percentage * (CRate - PRate), e.g. 1000 *
@@ -181,10 +181,10 @@ Partial Public Class clsTrxGoodwillScheduleMain
                        IsDBNumberNull(dgResult.Rows(iRows).Cells("Percentage").Value) <> 0 Then
                         dgResult.Rows(iRows).Cells("PrevTB_Amount").Value = Format(CDbl(dgResult.Rows(iRows).Cells("PrevTB_Amount").Value), FinmergeDecimalFormat)
                         dgResult.Rows(iRows).Cells("PieceTB_Amount").Value = Format(CDbl(dgResult.Rows(iRows).Cells("PieceTB_Amount").Value), FinmergeDecimalFormat)
-                        ' This branch formats TB_Amount with the integer format, while the other
-                        ' branches use the decimal format. The calculation below reads back this
+                        ' This branch formats TB_Amount with the decimal format, like the other
+                        ' branches. The calculation below reads back this
                         ' formatted value.
-                        dgResult.Rows(iRows).Cells("TB_Amount").Value = Format(CDbl(dgResult.Rows(iRows).Cells("TB_Amount").Value), FinmergeIntegerFormat)
+                        dgResult.Rows(iRows).Cells("TB_Amount").Value = Format(CDbl(dgResult.Rows(iRows).Cells("TB_Amount").Value), FinmergeDecimalFormat)
                         ' Example: ((800 - 500) * (1.2 - 1.1) - (1000 - 500) * (1.3 - 1.25)) * 0.4
                         ' = (30 - 25) * 0.4 = 2.
                         dgResult.Rows(iRows).Cells("Amount").Value = Format(((CDbl(dgResult.Rows(iRows).Cells("PieceTB_Amount").Value) - _
