@@ -298,6 +298,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
             End With
             gf_IntializeCboMI(cboResult5MI)
             gf_InitializeGainLossAccount(cboWriteOff, cboReserve, cboOtherGoodwill, cboMI_PL)
+            gf_IntializeForm = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
