@@ -18,6 +18,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                 .OrderBy = "ORDER BY M_Entity_Main.Description"
                 .ReturnValue = "Description"
             End With
+            gf_IninitializeEntity = True
 
         Catch ex As Exception
 
