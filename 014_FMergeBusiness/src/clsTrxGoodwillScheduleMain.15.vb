@@ -68,8 +68,10 @@ Partial Public Class clsTrxGoodwillScheduleMain
 
             End With
 
-        Catch ex As Exception
+            Return True
 
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -229,17 +231,18 @@ Partial Public Class clsTrxGoodwillScheduleMain
                 ' rows.
                 If dblProfitLoss <> 0 Then
 
-                    dgResult.Rows.Add(1)
-                    rowRes = dgResult.Rows(dgResult.Rows.Count - 2)
-
                     'XX GET PROFIT AND LOSS
                     Dim rsPLPreAcq As DataSet
                     ' Only the first returned record is used. If no record comes back, the
                     ' indexing throws and is reported through gf_ErrorHandler.
                     rsPLPreAcq = clsCOA_LevelFour.gf_RetrieveRecord(CurrentPLPreAcq, "All")
+                    Dim drPLPreAcq As DataRow = rsPLPreAcq.Tables(0).Rows(0)
+
+                    dgResult.Rows.Add(1)
+                    rowRes = dgResult.Rows(dgResult.Rows.Count - 2)
                     With rowRes
-                        .Cells(0).Value = rsPLPreAcq.Tables(0).Rows(0).Item("COA_Code")
-                        .Cells(1).Value = rsPLPreAcq.Tables(0).Rows(0).Item("Description")
+                        .Cells(0).Value = drPLPreAcq.Item("COA_Code")
+                        .Cells(1).Value = drPLPreAcq.Item("Description")
                         .Cells(0).Tag = CurrentPLPreAcq
                         .Cells(1).Tag = CurrentPLPreAcq
                         ' The sign is flipped like the balance rows above.
