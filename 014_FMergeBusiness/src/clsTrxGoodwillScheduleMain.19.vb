@@ -187,7 +187,6 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                 If .Rows(i).Cells("Fin_COA_Code").Tag = dgResult4.Rows(j).Cells(1).Tag Then
 
                                     dgResult4.Rows(j).Cells(3).Value = Format(clsExtended.FormatNumber(.Rows(i).Cells("Forex_Debit").Value, True) - clsExtended.FormatNumber(.Rows(i).Cells("Forex_Credit").Value, True), FinmergeDecimalFormat)
-                                    dgResult4.Rows(j).Cells(5).Value = PLRate
 
                                     isFound = 1
 
