@@ -43,6 +43,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
             ' The grid is cleared even when the query returns no rows, so the totals then show
             ' zero.
             dgTB1.Rows.Clear()
+            numTB1ClosingRate.Text = Format(0, FinmergeExRateDecimalFormat)
+            numTB1AvrRate.Text = Format(0, FinmergeExRateDecimalFormat)
 
             With dsTB1
                 If .Tables.Count > 0 Then
