@@ -46,6 +46,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
             ' The grid is cleared before the result is checked, so an empty result leaves TB1 with
             ' no rows and zero totals, not stale data.
             dgTB1.Rows.Clear()
+            numTB1ClosingRate.Text = clsExtend.gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
+            numTB1AvrRate.Text = clsExtend.gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
 
             With dsTemp
                 If .Tables.Count > 0 Then
@@ -87,10 +89,10 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                 ' 50, 51, 52, 55 or 56. Each match overwrites the box, so the last
                                 ' such row in COA_Code order wins. For example, rows 100 (BS, rate
                                 ' 1.2) and 200 (BS, rate 1.3) leave 1.3. If no row matches, the
-                                ' box keeps whatever it showed before.
+                                ' box keeps the zero it was reset to above.
                                 If .Rows(i).Item("Type") = "BS" And (.Rows(i).Item("COA_LevelOne_Code") <> 50 And .Rows(i).Item("COA_LevelOne_Code") <> 51 And .Rows(i).Item("COA_LevelOne_Code") <> 52 And .Rows(i).Item("COA_LevelOne_Code") <> 55 And .Rows(i).Item("COA_LevelOne_Code") <> 56) Then numTB1ClosingRate.Text = clsExtend.gf_NumBoxFormatNumber(Format(clsExtended.IsDBNumberNull(.Rows(i).Item("Forex_Rate")), FinmergeExRateDecimalFormat))
                                 ' The average rate is likewise taken from the last PL row; with no
-                                ' PL row the box is left unchanged.
+                                ' PL row the box keeps the zero it was reset to above.
                                 If .Rows(i).Item("Type") = "PL" Then numTB1AvrRate.Text = clsExtend.gf_NumBoxFormatNumber(Format(clsExtended.IsDBNumberNull(.Rows(i).Item("Forex_Rate")), FinmergeExRateDecimalFormat))
 
                             Next
@@ -128,6 +130,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
             ' Cleared for the same reason as TB1: an empty result must not leave rows from an
             ' earlier goodwill code.
             dgTB2.Rows.Clear()
+            numTB2ClosingRate.Text = clsExtend.gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
+            numTB2AvrRate.Text = clsExtend.gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
 
             With dsTemp
                 If .Tables.Count > 0 Then
@@ -193,6 +197,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
 
             ' Cleared for the same reason as TB1.
             dgTB3.Rows.Clear()
+            numTB3ClosingRate.Text = clsExtend.gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
+            numTB3AvrRate.Text = clsExtend.gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
 
             With dsTemp
                 If .Tables.Count > 0 Then
