@@ -42,7 +42,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
 
             Return f_TotalGoodwillAmt
         Catch ex As Exception
-            ' Any exception also returns 0, so callers cannot tell a failure from a zero amount.
+            ' Any exception is reported and also returns 0, so callers cannot tell a failure from a zero amount.
+            gclsError.gf_ErrorHandler(ex, True)
             Return 0
         End Try
 
@@ -84,7 +85,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                 ' Sums column 5 across the grid, skipping Nothing and DBNull cells. The total is
                 ' shown in txtPAcquisition for every type.
                 For J = 0 To .Rows.Count - 1
-                    If CStr(.Rows(0).Cells(0).Value) > "" Then
+                    If CStr(.Rows(J).Cells(0).Value) > "" Then
                         If (.Rows(J).Cells(5).Value IsNot Nothing) And (Not IsDBNull(.Rows(J).Cells(5).Value)) Then
                             f_acquisition = f_acquisition + clsExtended.IsDBNumberNull(.Rows(J).Cells(5).Value)
                         End If
