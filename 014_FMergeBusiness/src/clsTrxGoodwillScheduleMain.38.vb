@@ -62,6 +62,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
             dtGW3.Rows.Clear()
             dtGW4.Rows.Clear()
             dtGW5.Rows.Clear()
+            dtGW8.Rows.Clear()
             dtPiecemealGW.Rows.Clear()
             dtGW10.Rows.Clear()
 
@@ -844,7 +845,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
 
             End Select
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
