@@ -58,8 +58,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     drGW("DispTB_Amount") = 0
                     drGW("Percentage") = ""
                     ' CDbl throws on empty or non-numeric text. The exception is caught at the end
-                    ' of the method, so rows added before that point stay and the rest are not
-                    ' built.
+                    ' of the method, where the rows already added are cleared and the exception
+                    ' is passed on to the caller.
                     drGW("Amount") = Format(CDbl(txtDisposalProceed.Text), FinmergeIntegerFormat)
                     drGW("GroupType") = "A"
                     dtGW3.Rows.Add(drGW)
@@ -307,7 +307,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
             End Select
 
         Catch ex As Exception
-
+            dtGW3.Rows.Clear()
+            Throw
         End Try
 
     End Sub
