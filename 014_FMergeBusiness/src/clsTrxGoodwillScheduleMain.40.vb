@@ -42,8 +42,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
                        ByRef numOthResultRemeasurementShareHeldPriorSubsi As FMerge_TextBox)
 
 
-        ' Any exception leaves the method without a message. dtblGW9 then holds only the rows
-        ' added before the failure.
+        ' Any exception leaves dtblGW9 empty and is passed on to the caller, which shows it and
+        ' shows no report.
         Try
 
             Dim strGWType As String
@@ -332,7 +332,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                     drGW9.Item("JournalNo") = IsDBStrNull(dgrGW9.Cells("JournalNo").Value)
                                     ' CDate throws if the JournalDate cell is empty or cannot be
                                     ' read as a date. The exception ends the method through the
-                                    ' outer Catch, and the rows already added stay in dtblGW9.
+                                    ' outer Catch, which empties dtblGW9.
                                     drGW9.Item("JournalDate") = IsDBStrNull(Format(CDate(dgrGW9.Cells("JournalDate").Value), "dd MMM yyyy"))
                                     drGW9.Item("AccountDesc") = IsDBStrNull(dgrGW9.Cells("Description").Value)
                                     ' A journal line is signed as Debit minus Credit, so debits
@@ -643,7 +643,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
             End Select
 
         Catch ex As Exception
-
+            dtblGW9.Rows.Clear()
+            Throw
         End Try
 
 
