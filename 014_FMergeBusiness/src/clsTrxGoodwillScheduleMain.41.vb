@@ -50,8 +50,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
                 strReportPath = "Rpt_Goodwill.rdlc"
 
                 ' When the dataset has no tables, nothing is shown and no message is given. Any
-                ' exception in this method, including one from the period lookup, ends it silently
-                ' with no report.
+                ' exception in this method, including one from the period lookup, is passed on to
+                ' the caller, which shows it, and no report is shown.
                 If GoodwillDS.Tables.Count > 0 Then
                     clsData.ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, GoodwillDS, strHeaderRpt, strDatasetHdr, strReportPath, cboEntity.Text, ""))
                 End If
@@ -160,7 +160,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
 
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
