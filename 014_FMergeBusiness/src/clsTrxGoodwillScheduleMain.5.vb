@@ -288,6 +288,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
             '----------------------------------------------------------------------------------------
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
