@@ -103,7 +103,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                 End If
             End With
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -278,7 +278,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                 End If
             End With
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 End Class
