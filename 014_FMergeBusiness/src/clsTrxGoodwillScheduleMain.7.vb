@@ -111,6 +111,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     End With
             End Select
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -158,6 +159,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     End With
             End Select
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -263,6 +265,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     End With
             End Select
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 #End Region
