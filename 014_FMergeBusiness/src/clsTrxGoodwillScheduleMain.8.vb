@@ -410,7 +410,7 @@ UnadvisedExit:
                     Select Case ClickColumn
                         Case 0, 1
 
-                            sCondition1 = "WHERE M_COA_LevelFour.GroupCode='" & gCompanyCode & "' AND M_COA_LevelOne.M_COA_LevelOne.Type='PL' " _
+                            sCondition1 = "WHERE M_COA_LevelFour.GroupCode='" & gCompanyCode & "' AND M_COA_LevelOne.Type='PL' " _
                                         & " ORDER BY CAST(COA_Code as NUMERIC) "
 
                             sLookUpField = "Account"
@@ -438,7 +438,7 @@ UnadvisedExit:
                         Select Case ClickColumn
                             Case 0, 1
 
-                                sCondition1 = "WHERE M_COA_LevelFour.GroupCode='" & gCompanyCode & "' AND M_COA_LevelOne.M_COA_LevelOne.Type='BS' AND M_COA_LevelOne.COA_LevelOne_Code IN ('50','51','52','55','56') " _
+                                sCondition1 = "WHERE M_COA_LevelFour.GroupCode='" & gCompanyCode & "' AND M_COA_LevelOne.Type='BS' AND M_COA_LevelOne.COA_LevelOne_Code IN ('50','51','52','55','56') " _
                                                 & " ORDER BY CAST(COA_Code as NUMERIC) "
 
                                 If ClickColumn = 0 Then
@@ -459,7 +459,7 @@ UnadvisedExit:
                         Select Case ClickColumn
                             Case 0, 1
 
-                                sCondition1 = "WHERE M_COA_LevelFour.GroupCode='" & gCompanyCode & "' AND M_COA_LevelOne.M_COA_LevelOne.Type='PL' " _
+                                sCondition1 = "WHERE M_COA_LevelFour.GroupCode='" & gCompanyCode & "' AND M_COA_LevelOne.Type='PL' " _
                                                 & " ORDER BY CAST(COA_Code as NUMERIC) "
 
                                 If ClickColumn = 0 Then
@@ -510,7 +510,7 @@ UnadvisedExit:
                         Select Case ClickColumn
                             Case 0, 1
 
-                                sCondition1 = "WHERE M_COA_LevelFour.GroupCode='" & gCompanyCode & "' AND M_COA_LevelOne.M_COA_LevelOne.Type='BS' AND M_COA_LevelOne.COA_LevelOne_Code IN ('50','51','52','55','56') " _
+                                sCondition1 = "WHERE M_COA_LevelFour.GroupCode='" & gCompanyCode & "' AND M_COA_LevelOne.Type='BS' AND M_COA_LevelOne.COA_LevelOne_Code IN ('50','51','52','55','56') " _
                                                 & " ORDER BY CAST(COA_Code as NUMERIC) "
 
                                 If ClickColumn = 0 Then
@@ -530,7 +530,7 @@ UnadvisedExit:
                         Select Case ClickColumn
                             Case 0, 1
 
-                                sCondition1 = "WHERE M_COA_LevelFour.GroupCode='" & gCompanyCode & "' AND M_COA_LevelOne.M_COA_LevelOne.Type='PL' " _
+                                sCondition1 = "WHERE M_COA_LevelFour.GroupCode='" & gCompanyCode & "' AND M_COA_LevelOne.Type='PL' " _
                                             & " ORDER BY CAST(COA_Code as NUMERIC) "
 
                                 If ClickColumn = 0 Then
