@@ -146,6 +146,9 @@ Partial Public Class clsTrxInterco
                             lngJournal = lngJournal + 1
                         End If
 
+                        .Rows(i).Cells("Debit").ErrorText = ""
+                        .Rows(i).Cells("Credit").ErrorText = ""
+
                         ' Zero passes the check. Only amounts below zero are flagged.
                         If IsDBNumberNull(.Rows(i).Cells("Debit").Value) < 0 Then
                             .Rows(i).Cells("Debit").ErrorText = clsError.resourcesError.GetString("PositiveAmtOnly")
