@@ -163,11 +163,10 @@ Partial Public Class clsTrxInterco
                         arrstrEntity1 = Split(Trim(clsExtended.IsDBStrNull(.Rows(intIndex).Cells("EntityI").Tag)), "|")
                         arrstrEntity2 = Split(Trim(clsExtended.IsDBStrNull(.Rows(intIndex).Cells("EntityII").Tag)), "|")
 
-                        If arrstrEntity1.Length > 0 Then
-                            If arrstrEntity2.Length > 0 Then
+                        If arrstrEntity1.Length > 1 Then
+                            If arrstrEntity2.Length > 1 Then
                                 ' Both Tags are read as "code|reference" and element 1 is
-                                ' used, so a Tag without "|" throws here and the empty Catch
-                                ' ends the loop for all remaining grid rows.
+                                ' used, so a Tag without "|" is skipped.
                                 strCOA = "Fin_Interco_EntityCode = '" & arrstrEntity1(0) & "' AND " & _
                                          "EntityReference = '" & arrstrEntity1(1) & "' AND " & _
                                          "Fin_Interco_EntityDealCode = '" & arrstrEntity2(0) & "' AND " & _
@@ -187,8 +186,8 @@ Partial Public Class clsTrxInterco
                         arrstrEntity1 = Split(Trim(clsExtended.IsDBStrNull(.Rows(intIndex).Cells("EntityII").Tag)), "|")
                         arrstrEntity2 = Split(Trim(clsExtended.IsDBStrNull(.Rows(intIndex).Cells("EntityI").Tag)), "|")
 
-                        If arrstrEntity1.Length > 0 Then
-                            If arrstrEntity2.Length > 0 Then
+                        If arrstrEntity1.Length > 1 Then
+                            If arrstrEntity2.Length > 1 Then
                                 strCOA = "Fin_Interco_EntityCode = '" & arrstrEntity1(0) & "' AND " & _
                                          "EntityReference = '" & arrstrEntity1(1) & "' AND " & _
                                          "Fin_Interco_EntityDealCode = '" & arrstrEntity2(0) & "' AND " & _
@@ -205,8 +204,8 @@ Partial Public Class clsTrxInterco
                         arrstrEntity1 = Split(Trim(clsExtended.IsDBStrNull(.Rows(intIndex).Cells("EntityI").Tag)), "|")
                         arrstrEntity2 = Split(Trim(clsExtended.IsDBStrNull(.Rows(intIndex).Cells("EntityII").Tag)), "|")
 
-                        If arrstrEntity1.Length > 0 Then
-                            If arrstrEntity2.Length > 0 Then
+                        If arrstrEntity1.Length > 1 Then
+                            If arrstrEntity2.Length > 1 Then
                                 ' With Exclude unchecked, the filter is narrowed to the single
                                 ' account code held in the AccCode Tag.
                                 strCOA = "Fin_Interco_EntityCode = '" & arrstrEntity1(0) & "' AND " & _
@@ -226,8 +225,8 @@ Partial Public Class clsTrxInterco
                         arrstrEntity1 = Split(Trim(clsExtended.IsDBStrNull(.Rows(intIndex).Cells("EntityII").Tag)), "|")
                         arrstrEntity2 = Split(Trim(clsExtended.IsDBStrNull(.Rows(intIndex).Cells("EntityI").Tag)), "|")
 
-                        If arrstrEntity1.Length > 0 Then
-                            If arrstrEntity2.Length > 0 Then
+                        If arrstrEntity1.Length > 1 Then
+                            If arrstrEntity2.Length > 1 Then
                                 strCOA = "Fin_Interco_EntityCode = '" & arrstrEntity1(0) & "' AND " & _
                                          "EntityReference = '" & arrstrEntity1(1) & "' AND " & _
                                          "Fin_Interco_EntityDealCode = '" & arrstrEntity2(0) & "' AND " & _
@@ -245,8 +244,10 @@ Partial Public Class clsTrxInterco
                 Next
             End With
 
+            Return True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
