@@ -173,6 +173,7 @@ Partial Public Class clsTrxInterco
                 ' An update deletes the existing record inside the transaction and writes it again
                 ' in full. Every detail list is inserted from scratch, not merged.
                 If Not gf_DeleteRecord(sInterCoCode, False, sFormName) Then
+                    gf_SaveRecord = False
                     Call gf_RollbackTrans()
                     gf_DropBulkTable(sTempDBTableName, sTempLedgerCOADBTableName)
                     gf_DeleteMTableSequence(sTempDBTableName, sTempLedgerCOADBTableName)
