@@ -189,7 +189,10 @@ Partial Public Class clsTrxInterco
                     Next
                 End With
             End If
+            Return True
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            Return False
         End Try
     End Function
 
@@ -252,14 +255,14 @@ Partial Public Class clsTrxInterco
                         strEntityDesc = CStr(.Rows(intRow).Item("EntityDesc"))
                         strEntityRef = CStr(.Rows(intRow).Item("EntityReference"))
                         ' The inner loop starts at intRow, so each pair is added only once, in one
-                        ' order, and equal codes are skipped. Checking A, B and C gives (A,B),
-                        ' (A,C) and (B,C), which is n(n-1)/2 = 3 rows. Codes are compared without
-                        ' their EntityReference.
+                        ' order, and an entity is not paired with itself. Checking A, B and C gives (A,B),
+                        ' (A,C) and (B,C), which is n(n-1)/2 = 3 rows. Codes are compared together
+                        ' with their EntityReference.
                         For intRowInside = intRow To .Rows.Count - 1
                             strEntityCodeII = CStr(.Rows(intRowInside).Item("EntityCode"))
                             strEntityDescII = CStr(.Rows(intRowInside).Item("EntityDesc"))
                             strEntityRefII = CStr(.Rows(intRowInside).Item("EntityReference"))
-                            If strEntityCode <> strEntityCodeII Then
+                            If strEntityCode <> strEntityCodeII OrElse strEntityRef <> strEntityRefII Then
                                 Dim rRow As DataRow
                                 rRow = dtEntityExclude.NewRow
                                 rRow.Item("EntityCode") = strEntityCode
@@ -376,7 +379,7 @@ Partial Public Class clsTrxInterco
                                                                 " AND EntityReferenceII = '" & _
                                                                 strEntityRefII & "'")
 
-                                sfff(cntRRow).Delete()
+                                If cntRRow < sfff.Length Then sfff(cntRRow).Delete()
                             Next
                         End If
 
@@ -390,15 +393,15 @@ Partial Public Class clsTrxInterco
 
                         If rRowII.Length > 0 Then
                             For cntRRow As Integer = rRowII.Length - 1 To 0 Step -1
-                                Dim sfff() As DataRow = .Select("EntityCode = " & strEntityCodeII & _
+                                Dim sfff() As DataRow = .Select("EntityCode = " & strEntityCode & _
                                                                 " AND EntityCodeII = " & _
-                                                                strEntityCode & _
+                                                                strEntityCodeII & _
                                                                 " AND EntityReference = '" & _
-                                                                strEntityRefII & "'" & _
+                                                                strEntityRef & "'" & _
                                                                 " AND EntityReferenceII = '" & _
-                                                                strEntityRef & "'")
+                                                                strEntityRefII & "'")
 
-                                sfff(cntRRow).Delete()
+                                If cntRRow < sfff.Length Then sfff(cntRRow).Delete()
                             Next
                         End If
                     Next
@@ -410,8 +413,10 @@ Partial Public Class clsTrxInterco
             dgCOAExclude.Refresh()
             ' After this the combined list exists only in dtCOAExcludeTemp.
             dgCOAExclude.Rows.Clear()
+            Return True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            Return False
         End Try
     End Function
 
