@@ -26,7 +26,7 @@ Partial Public Class clsTrxInterco
                                 If sVal2.Length > 0 Then
                                     ' A row goes if either its book side or its deal side matches
                                     ' the given entity and reference pair.
-                                    If (sVal1(0) = sEntity And sVal1(1) = sEntityReference) Or (sVal2(0) = sEntity And sVal2(1) = sEntityReference) Then
+                                    If (sVal1.Length > 1 AndAlso sVal1(0) = sEntity AndAlso sVal1(1) = sEntityReference) OrElse (sVal2.Length > 1 AndAlso sVal2(0) = sEntity AndAlso sVal2(1) = sEntityReference) Then
                                         dgdataGridView.Rows.RemoveAt(iCtr)
                                     End If
                                 End If
@@ -35,8 +35,10 @@ Partial Public Class clsTrxInterco
                     Next
                 End If
             End With
+            gf_DataGridEntityDeletion = True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_DataGridEntityDeletion = False
         End Try
     End Function
 
@@ -50,7 +52,7 @@ Partial Public Class clsTrxInterco
                             If sVal1.Length > 0 Then
                                 ' The tag is "entity|reference", and only the single tag cell is
                                 ' compared here.
-                                If sVal1(0) = sEntity And sVal1(1) = sEntityReference Then
+                                If sVal1.Length > 1 AndAlso sVal1(0) = sEntity AndAlso sVal1(1) = sEntityReference Then
                                     dgdataGridView.Rows.RemoveAt(iCtr)
                                 End If
                             End If
@@ -58,8 +60,10 @@ Partial Public Class clsTrxInterco
                     Next
                 End If
             End With
+            gf_DataGridCOASelectEntityDeletion = True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_DataGridCOASelectEntityDeletion = False
         End Try
     End Function
 
@@ -67,7 +71,7 @@ Partial Public Class clsTrxInterco
         Try
             With objDataTable
                 If .Rows.Count > 0 Then
-                    Dim objRows() As DataRow = .Select(sEntityColName & " = '" & sEntity & "' AND " & sEntityReferenceColName & " = '" & sEntityReference & "'")
+                    Dim objRows() As DataRow = .Select(sEntityColName & " = '" & Replace(sEntity, "'", "''") & "' AND " & sEntityReferenceColName & " = '" & Replace(sEntityReference, "'", "''") & "'")
                     If objRows.Length > 0 Then
                         For iCtr As Integer = objRows.Length - 1 To 0 Step -1
                             ' Delete marks loaded rows as Deleted instead of dropping them, so the
