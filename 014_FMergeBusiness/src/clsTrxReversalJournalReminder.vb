@@ -419,6 +419,7 @@ Public Class clsTrxReversalJournalReminder
 
                 .Columns(6).Name = "CustomerAssets"
             End With
+            Return True
         Catch ex As Exception
             Return False
         End Try
