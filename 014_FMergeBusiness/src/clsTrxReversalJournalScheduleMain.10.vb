@@ -49,10 +49,8 @@ Partial Public Class clsTrxReversalJournalScheduleMain
 
             With dgResult
                 For i = 0 To .Rows.Count - 1
-                    ' The guard reads row 0 on every pass, not row i, so it switches the whole
-                    ' loop on or off: if the first row's first cell is empty, nothing is summed
-                    ' and every total stays 0.
-                    If CStr(.Rows(0).Cells(0).Value) > "" Then
+                    ' Rows whose first cell is empty are skipped and add nothing to the totals.
+                    If CStr(.Rows(i).Cells(0).Value) > "" Then
                         If .Rows(i).Cells("FinCOACode").Tag = strMICOACode Then
                             ' Net amount for rows whose FinCOACode tag matches the chosen account.
                             ' For example, debit 100 and credit 30 add 70; a credit-only row of 40
@@ -215,6 +213,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                     If dsReversalJrRatio.Tables.Count > 0 Then ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dsReversalJrRatio, strReportTitle, strReportName, strFootNote, cboEntity.Text, ""))
             End Select
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 #End Region
