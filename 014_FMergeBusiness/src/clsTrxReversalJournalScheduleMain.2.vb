@@ -158,7 +158,10 @@ Partial Public Class clsTrxReversalJournalScheduleMain
 
             ' This read has to happen before the delete, because its values feed the audit entry.
             ' If no header row is found, every field stays an empty string.
-            Call gf_RetrieveRecord(sFinReversalJournalCode, sFinReversalJournalType, sExtraDescription, sFinPeriodCode, sFiscalPeriod, sEntityCode, sDescription, sAggregateCode)
+            If gf_RetrieveRecord(sFinReversalJournalCode, sFinReversalJournalType, sExtraDescription, sFinPeriodCode, sFiscalPeriod, sEntityCode, sDescription, sAggregateCode) = False Then
+                gf_DeleteRecord = False
+                Exit Function
+            End If
 
             sFinYear = ""
             sFinPeriod = ""
@@ -188,7 +191,8 @@ Partial Public Class clsTrxReversalJournalScheduleMain
 
 #Region "Retrieve"
     ''' <summary>
-    ''' Results come back only through the ByRef arguments, taken from the first matching row. When
+    ''' Results come back through the ByRef arguments, taken from the first matching row; the function
+    ''' returns False when an error occurs. When
     ''' no row matches, or an error occurs, the arguments keep whatever values they had on entry.
     ''' </summary>
     Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sFinReversalJournalType As String, ByRef sExtraDescription As String, _
@@ -223,8 +227,8 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            ' A NULL in any of these columns raises an exception that the empty
-                            ' Catch swallows. The outputs after that column then keep their prior
+                            ' A NULL in any of these columns raises an exception that the Catch
+                            ' reports. The outputs after that column then keep their prior
                             ' values.
                             sFinReversalJournalType = .Rows(0).Item("Fin_ReversalJournalType")
                             sExtraDescription = .Rows(0).Item("ExtraDescription")
@@ -238,7 +242,10 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                 End If
             End With
 
+            gf_RetrieveRecord = True
         Catch ex
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_RetrieveRecord = False
         End Try
     End Function
 #End Region
