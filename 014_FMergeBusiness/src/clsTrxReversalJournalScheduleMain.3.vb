@@ -325,7 +325,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                         .Columns(0).HeaderText = "Account Code"
                         .Columns(0).Name = "AccCode"
                         .Columns(0).Tag = "Fin_COA_Code"
-                        .Columns(0).Width = Len(.Columns(0).HeaderText)
+                        .Columns(0).Width = Len(.Columns(0).HeaderText) * 20
 
                         .Columns.Insert(1, New DrateTix.FMerge_DataGridViewEntry.LookupColumn)
                         .Columns(1).HeaderText = "Description"
