@@ -48,7 +48,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
             With dsData
                 If .Tables.Count > 0 Then
                     If .Tables(0).Rows.Count > 0 Then
-                        strPrevYearEndDate = .Tables(0).Rows(0).Item(0)
+                        strPrevYearEndDate = clsExtended.IsDBStrNull(.Tables(0).Rows(0).Item(0))
                     End If
                 End If
             End With
@@ -236,7 +236,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                                                         For intCounterInnerLoop3 = 0 To .Rows.Count - 1
                                                             'Calculate New Amount Based on Journal Grouping Criteria
                                                             If clsExtended.IsDBStrNull(.Rows.Item(intCounterInnerLoop3).Cells("Fin_COA_Code").Tag) > "" And clsExtended.IsDBStrNull(.Rows.Item(intCounterInnerLoop3).Cells("JournalNo").Tag) > "" Then
-                                                                If .Rows.Item(intCounterInnerLoop3).Cells("Fin_COA_Code").Tag = .Rows.Item(intCounterInnerLoop2PL).Cells("Fin_COA_Code").Tag Then
+                                                                If intCounterInnerLoop3 = intCounterInnerLoop2PL Then
                                                                     If CDate(.Rows.Item(intCounterInnerLoop3).Cells("JournalDate").Value) > CDate(strPrevYearEndDate) Then
                                                                         dblTotalDebit = 0.0
                                                                         dblTotalDebit += clsExtended.IsDBNumberNull(.Rows.Item(intCounterInnerLoop3).Cells("Debit").Value) - clsExtended.IsDBNumberNull(.Rows.Item(intCounterInnerLoop3).Cells("Credit").Value)
