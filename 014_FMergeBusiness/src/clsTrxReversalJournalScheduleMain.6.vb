@@ -45,7 +45,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            strMinDateInFin_Period = .Rows(0).Item(0)
+                            strMinDateInFin_Period = clsExtended.IsDBStrNull(.Rows(0).Item(0))
                         End If
                     End With
                 End If
@@ -233,7 +233,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                                                                 For iIndex2 = 0 To .Rows.Count - 1 Step 1
                                                                     If clsExtended.IsDBStrNull(.Rows(iIndex2).Cells("Fin_COA_Code").Tag) > "" _
                                                                         And clsExtended.IsDBStrNull(.Rows(iIndex2).Cells("JournalNo").Tag) > "" Then
-                                                                        If .Rows(iIndex2).Cells("Fin_COA_Code").Tag = .Rows(iIndex1).Cells("Fin_COA_Code").Tag Then
+                                                                        If iIndex2 = iIndex1 Then
                                                                             If CDate(.Rows(iIndex2).Cells("JournalDate").Value) > strMinDateInFin_Period Then
                                                                                 Dim dbTarget As Double = 0
                                                                                 dbTarget += clsExtended.IsDBNumberNull(.Rows(iIndex2).Cells("Debit").Value) - clsExtended.IsDBNumberNull(.Rows(iIndex2).Cells("Credit").Value)
@@ -386,7 +386,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                                                     For iIndex2 = 0 To .Rows.Count - 1 Step 1
                                                         If clsExtended.IsDBStrNull(.Rows(iIndex2).Cells("Fin_COA_Code").Tag) > "" _
                                                                 And clsExtended.IsDBStrNull(.Rows(iIndex2).Cells("JournalNo").Tag) > "" Then
-                                                            If .Rows(iIndex2).Cells("Fin_COA_Code").Tag = .Rows(iIndex1).Cells("Fin_COA_Code").Tag Then
+                                                            If iIndex2 = iIndex1 Then
                                                                 If CDate(.Rows(iIndex2).Cells("JournalDate").Value) <= strMinDateInFin_Period Then
 
                                                                     Dim dbTarget As Double = 0
@@ -416,7 +416,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                                                         For iIndex2 = 0 To .Rows.Count - 1 Step 1
                                                             If clsExtended.IsDBStrNull(.Rows(iIndex2).Cells("Fin_COA_Code").Tag) > "" _
                                                                         And clsExtended.IsDBStrNull(.Rows(iIndex2).Cells("JournalNo").Tag) > "" Then
-                                                                If .Rows(iIndex2).Cells("Fin_COA_Code").Tag = .Rows(iIndex1).Cells("Fin_COA_Code").Tag Then
+                                                                If iIndex2 = iIndex1 Then
 
                                                                     If CDate(.Rows(iIndex2).Cells("JournalDate").Value) <= strMinDateInFin_Period Then
 
