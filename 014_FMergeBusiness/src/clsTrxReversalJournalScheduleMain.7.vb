@@ -57,7 +57,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                 If .Tables.Count > 0 Then
                     dt = .Tables(0)
 
-                    If dt.Rows.Count > 0 Then
+                    If dt.Rows.Count > 0 AndAlso Not IsDBNull(dt.Rows(0).Item(0)) Then
                         sDate = dt.Rows(0).Item(0)
                     End If
                     dt = Nothing
