@@ -45,7 +45,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            minStartDate = .Rows(0).Item(0)
+                            minStartDate = clsExtended.IsDBStrNull(.Rows(0).Item(0))
                         End If
                     End With
                 End If
