@@ -60,7 +60,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain : Inherits clsData
 
                 'Second Condition Where Sell All (remain x 0%) Both Condition Have Same Fin_COA_Code X 0
 
-                Dim drCheck() As DataRow = dtblReversalJrRatio.Select("Fin_COA_Code='" & sFin_COA_Code & "' AND Fin_DetailCOA_Code = '" & sFin_DetailCOA_Code & "' AND " & "JournalNo='" & sJournalNo & "' AND Reversal_Amt ='" & FormatNumber(numCompute, False) & "'")
+                Dim drCheck() As DataRow = dtblReversalJrRatio.Select("Fin_COA_Code='" & sFin_COA_Code & "' AND Fin_DetailCOA_Code = '" & sFin_DetailCOA_Code & "' AND " & "JournalNo='" & sJournalNo & "' AND Reversal_Amt ='" & FormatNumber(numCompute * numRatio, False) & "'")
                 ' A row is added only when no existing row matches all four filter values, so
                 ' nothing is added when such a row is already present. Reversal_Amt is
                 ' compared as text in the FormatNumber form.
