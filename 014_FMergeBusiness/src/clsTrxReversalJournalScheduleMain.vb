@@ -377,8 +377,8 @@ Partial Public Class clsTrxReversalJournalScheduleMain
 
                     sFinPeriodCode = ""
 
-                    ' The stored period code is turned into its display form for the audit text.
-                    Call gs_RetrieveFinancialYearNPeriod(sPreSetupCode, sFinYearCode, sFinPeriodCode)
+                    ' The new period code is turned into its display form for the audit text.
+                    Call gs_RetrieveFinancialYearNPeriod(iFinPeriodCode, sFinYearCode, sFinPeriodCode)
                     sAuditTrail = sAuditTrail & "Transaction period has been change from """ & sFromDate & """ to """ & sFinPeriodCode & """"
 
                 End If
