@@ -138,6 +138,7 @@ Public Class clsTrx_COAMap_Additional
             _ds = gf_ExecuteDataset(_strSQLSTring)
             If _ds.Tables(0).Rows.Count > 0 Then
                 gclsError.gf_ErrorHandler("DuplicateCOALevel5", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
+                gf_RollbackTrans()
                 Return False
             End If
 
