@@ -75,6 +75,7 @@ Public Class clsUser
 
             'Enable txtUserId for allowing user input
             txtUserId.Enabled = True
+            Return True
 
         Catch ex As Exception
             'Error Handler
@@ -303,7 +304,9 @@ Public Class clsUser
             oDS = clsConnection.gf_ExecuteDataset("SELECT * FROM M_User WITH (NOLOCK) WHERE LoginId ='" & MUserId & "'")
 
             If oDS.Tables(0).Rows.Count > 0 Then
-                Call gf_RetrieveRecord(MUserId, sLoginID, sOldUserName)
+                If gf_RetrieveRecord(MUserId, sLoginID, sOldUserName) = False Then
+                    Return False
+                End If
                 If sOldUserName <> txtUserName.Text Then
                     strRemarks = "User name been change from """ & sOldUserName & """ to """ & txtUserName.Text & """"
                 End If
@@ -362,6 +365,7 @@ Public Class clsUser
                 'Save M_UserGroup_Access
                 Me.SaveM_UserGroup_Access(cboUserGroup, MUserId, oParamLoginIdRtn.Value, PreviousGroupId)
             End If
+            Return True
 
         Catch ex As Exception
             'Error Handler
@@ -452,6 +456,7 @@ Public Class clsUser
             Dim strSQL As String
 
             'Initialitze Value
+            gf_RetrieveRecord = True
             oDS = New DataSet
 
             'To Retrieve data from table based on LoginID
@@ -473,6 +478,8 @@ Public Class clsUser
             End With
 
         Catch ex As Exception
+            gf_RetrieveRecord = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -503,7 +510,10 @@ Public Class clsUser
                     'Audit Trail
                     sUserLogin = ""
                     sUserName = ""
-                    Call gf_RetrieveRecord(sMUserId, sUserLogin, sUserName)
+                    If gf_RetrieveRecord(sMUserId, sUserLogin, sUserName) = False Then
+                        gf_DeleteRecord = False
+                        Exit Function
+                    End If
                     If clsExtended.gf_AuditTrialInsert(sFormName, sUserLogin, "", "", "", _
                         sUserName, "", "", "", "", "", "", "", "", "Delete", False, "") = False Then
                         gf_DeleteRecord = False
@@ -522,10 +532,12 @@ Public Class clsUser
                     'Execute deletion on M_UserGroup_Access table
                     oDS = clsConnection.gf_ExecuteDataset("DELETE FROM M_UserGroup_Access WHERE LoginId='" & sMUserId & "'")
 
+                Else
+                    Return False
                 End If
             Else
                 gclsError.gf_ErrorHandler("UserGroupDelete", MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
-
+                Return False
             End If
 
             'Return Value
