@@ -212,6 +212,7 @@ Public Class clsUserGroup
             dgvSummary.dgvData.Columns("Description").HeaderText = "Description"
             ' The code column is hidden from view but stays in the bound table.
             dgvSummary.dgvData.Columns("Fin_UserGroupCode").Visible = False
+            Return True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -313,6 +314,7 @@ Public Class clsUserGroup
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sStoredProcedure, _
                                                     FinUserGroupCodeParam, GroupNameParam, DescriptionParam, _
                                                     IIf(sGroupID = "0", CodeOutparam, Nothing))
+            Return True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -431,6 +433,7 @@ Public Class clsUserGroup
 
                 sStoredProcedure = "Finproc_M_New_GroupAccessDelete"
                 clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sStoredProcedure, FinUserGroupCodeParam)
+                Return True
             End If
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
