@@ -739,7 +739,7 @@ Public Class clsWAcquisitionGoodwill
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
