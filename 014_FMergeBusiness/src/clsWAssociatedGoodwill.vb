@@ -101,6 +101,7 @@ Public Class clsWAssociatedGoodwill : Inherits clsWProcessAssociate
             Dim numTotalInvestment As Double = 0
             Dim numTotalEquity As Double
             Dim numEquity As Double
+            Dim intGoodwillRow As Integer = 0
 
             ' This is the acquired share of the associate. Example: 300 shares purchased of
             ' 1,000 issued gives 0.3. A non-numeric entry throws and goes to the handler. Zero
@@ -183,6 +184,7 @@ Public Class clsWAssociatedGoodwill : Inherits clsWProcessAssociate
                 ' found, the indexer throws and the handler takes over.
                 Dim dsResult As DataSet = .gf_RetrieveRecord(cboGoodwill.Text("Fin_COA_Code"), "All")
                 dgResult.Rows.Add(1)
+                intGoodwillRow = dgResult.RowCount - 1
 
                 With dgResult.Rows(dgResult.RowCount - 1)
                     .Cells(0).Value = dsResult.Tables(0).Rows(0).Item("COA_Code")
@@ -296,10 +298,10 @@ Public Class clsWAssociatedGoodwill : Inherits clsWProcessAssociate
             If numDebit.Text - numCredit.Text <> 0 Then
                 Dim flag As Integer = 0
                 With dgResult
-                    For intRowCount As Integer = 0 To .Rows.Count - 1
+                    For intRowCount As Integer = intGoodwillRow To .Rows.Count - 1
                         ' The first row whose tag equals the chosen goodwill code is the one
-                        ' adjusted. An associate account line posted to the same account comes
-                        ' before the goodwill row, so it would be found first.
+                        ' adjusted. The search starts at the goodwill row, so an associate
+                        ' account line posted to the same account, which comes earlier, is skipped.
                         If clsExtended.IsDBNumberNothing(dgResult.Rows(intRowCount).Cells("Fin_COA_Code").Tag) <> 0 Then
                             If dgResult.Rows(intRowCount).Cells("Fin_COA_Code").Tag = cboGoodwill.Text("Fin_COA_Code") Then
                                 flag = intRowCount
@@ -338,6 +340,8 @@ Public Class clsWAssociatedGoodwill : Inherits clsWProcessAssociate
                     numGoodwillForexAmt = Math.Round(numGoodwillForexAmt, 0)
                 End With
             End If
+
+            gf_Generate_Journal = True
 
         Catch ex As Exception
             ' Any failure is reported through the shared handler. Rows already added to
