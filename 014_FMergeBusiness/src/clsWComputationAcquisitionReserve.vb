@@ -90,7 +90,7 @@ Public Class clsWComputationAcquisitionReserve
                                         dbltemp2 = 0
                                         For intCount = 0 To dgAdditional.Rows.Count - 1
                                             If dgAdditional.Rows(intCount).Cells("Fin_COA_Code").Value = .Rows(intRow).Cells("Fin_COA_Code").Value Then
-                                                dbltemp2 = (.Rows(intRow).Cells("Forex_Debit").Value - .Rows(intRow).Cells("Forex_Credit").Value) * numAdditionalPercentage
+                                                dbltemp2 = (dgAdditional.Rows(intCount).Cells("Forex_Debit").Value - dgAdditional.Rows(intCount).Cells("Forex_Credit").Value) * numAdditionalPercentage
                                                 Exit For
                                             End If
                                         Next
@@ -225,6 +225,7 @@ Public Class clsWComputationAcquisitionReserve
             ' The displayed totals are rounded to whole units.
             numDebit.Text = FormatNumber(numDebit.Text, False)
             numCredit.Text = FormatNumber(numCredit.Text, False)
+            Return True
 
         Catch ex As Exception
 
