@@ -30,6 +30,7 @@ Public Class clsWComputationMIExchangeReservePMAcqTB
             ' Both codes are mapped to their financial year, so the checks at 80 and 88 compare
             ' years, not periods.
             intFin_Period_Code = gf_RetrieveRecord(CStr(cboPeriod.Text("Fin_Period_Code")))
+            If intFin_Period_Code = 0 Then Return False
             intPrevFin_Period_Code = gf_RetrieveRecord(intPreviousPeriodCode)
 
             ' Ownership share as a fraction, e.g. 600 purchased over 1000 issued gives 0.6. A
@@ -183,13 +184,14 @@ Public Class clsWComputationMIExchangeReservePMAcqTB
 
             Return True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
 
     End Function
 
     ''' <summary>
-    ''' Returns 0 if the lookup fails, so two failed lookups count as the same year.
+    ''' Returns 0 if the lookup fails, so a previous period that is not found counts as another year.
     ''' </summary>
     Public Function gf_RetrieveRecord(ByRef sFinPeriodCode As String) As Integer
         Try
