@@ -174,7 +174,7 @@ Public Class clsWComputationMinorityInterest : Inherits clsWProcessAssociate
             numExtraMIForexAmt = 0
             ' This is the fraction of shares not purchased, and it is passed back to the caller.
             ' Example: 1,000,000 issued and 750,000 purchased give 0.25. Empty or non-numeric text
-            ' throws before the grid is cleared, so the old rows stay. A zero issue count gives an
+            ' throws, and the catch clears the grid and the totals. A zero issue count gives an
             ' infinite or NaN fraction instead of an error.
             numPercentage = 1 - (numTotalSharePurchase.Text / numTotalShareIssue.Text)
             ' Cleared only after the percentage parses.
@@ -280,7 +280,7 @@ Public Class clsWComputationMinorityInterest : Inherits clsWProcessAssociate
                 With dgResult.Rows(dgResult.RowCount - 1)
                     ' Rows(0) is read without a count check, so the minority interest and goodwill
                     ' lookups must both name existing accounts. Otherwise the catch ends the
-                    ' method with only the rows added so far, and the totals are not updated.
+                    ' method, clears the grid and zeroes the totals.
                     .Cells(0).Value = adsCOA.Tables(0).Rows(0)("COA_Code")
                     .Cells(1).Value = adsCOA.Tables(0).Rows(0)("Description")
                     .Cells(0).Tag = adsCOA.Tables(0).Rows(0)("Fin_COA_Code") 'need coa fin code
@@ -355,8 +355,8 @@ Public Class clsWComputationMinorityInterest : Inherits clsWProcessAssociate
                 ' net -1,500 and amount 2,000 give (-1,500 - 2,000) * -1 = 3,500, which is posted
                 ' as a debit.
                 numGoodwill = (numGoodwill - Math.Round(numTotalAmount, 0)) * -1
-                ' When goodwill is zero, neither the goodwill line nor the minority interest line
-                ' below is added, but the extra minority outputs are still set.
+                ' When goodwill is zero, the goodwill line is not added, but the minority interest
+                ' line below is still added and the extra minority outputs are still set.
                 If numGoodwill <> 0 Then
                     dgResult.Rows.Add(1)
                     With dgResult.Rows(dgResult.RowCount - 1)
@@ -389,6 +389,7 @@ Public Class clsWComputationMinorityInterest : Inherits clsWProcessAssociate
                         .Cells(5).Value = clsExtended.FormatNumber((Math.Round(CDbl(.Cells(5).Value), 0)), False)
                         .Cells(6).Value = clsExtended.FormatNumber((Math.Round(CDbl(.Cells(6).Value), 0)), False)
                     End With
+                End If
 
                     'NI line-(MI% * Sum (Goodwill))
                     dgResult.Rows.Add(1)
@@ -420,7 +421,6 @@ Public Class clsWComputationMinorityInterest : Inherits clsWProcessAssociate
                         .Cells(5).Value = clsExtended.FormatNumber((Math.Round(CDbl(.Cells(5).Value), 0)), False)
                         .Cells(6).Value = clsExtended.FormatNumber((Math.Round(CDbl(.Cells(6).Value), 0)), False)
                     End With
-                End If
 
                 ' numMIRate is the acquisition rate in both modes.
                 intMICOACode = 0
@@ -481,8 +481,14 @@ Public Class clsWComputationMinorityInterest : Inherits clsWProcessAssociate
             End If
             'end balancing of debit and credit
 
-        Catch ex As Exception
+            gf_Generate_Journal = True
 
+        Catch ex As Exception
+            dgResult.Rows.Clear()
+            numDebit.Text = clsExtended.FormatNumber(0, False)
+            numCredit.Text = clsExtended.FormatNumber(0, False)
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_Generate_Journal = False
         End Try
     End Function
     Public Function gf_RetrieveNetConsiderationAmount(ByRef sEntityCode As String, ByRef sPeriodCode As String) As Double
