@@ -69,8 +69,7 @@ Partial Public Class clsWDisposalGainLoss
             numGainLossDisposal = numGainLossDisposal + CDbl(numDisposalProceed.Text) - numAcquistion
             ' Adds the net write-off and amortised amount and takes off the net reserve, for
             ' example 1,000 + 650 + 100 - 300 = 1,450. The same three terms are taken back out
-            ' when the other-income line is posted, so they stay in the result only when that line
-            ' is skipped.
+            ' at the other-income step, whether or not that line is posted.
             numGainLossDisposal = numGainLossDisposal + numBalWriteOff + CDbl(numAmortised.Text) - numBalReserve
 
             Dim dtCode() As DataRow
@@ -644,8 +643,7 @@ Partial Public Class clsWDisposalGainLoss
 
             'Insert Other Income
             If dblCapital <> 0 Then
-                ' A zero net posts no other-income line and leaves numGainLossDisposal as set at
-                ' the start.
+                ' A zero net posts no other-income line.
                 dgResult.Rows.Add(1)
                 With dgResult.Rows(dgResult.RowCount - 1)
                     .Cells(0).Value = cboOtherIncome.Text("COA_Code")
@@ -681,6 +679,8 @@ Partial Public Class clsWDisposalGainLoss
                     .Cells(5).Value = FormatNumber(Math.Round(.Cells(5).Value, 0), False)
                     .Cells(6).Value = FormatNumber(Math.Round(.Cells(6).Value, 0), False)
                 End With
+            Else
+                numGainLossDisposal = numGainLossDisposal - (numBalWriteOff + IsDBNumberNull(numAmortised.Text) - numBalReserve)
             End If
 
             ' Totals cover every row of dgResult, including rows that were there before this call.
