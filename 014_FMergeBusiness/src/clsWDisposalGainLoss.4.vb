@@ -100,7 +100,7 @@ Partial Public Class clsWDisposalGainLoss
             Dim RowReserveOCI As DataGridViewRow
             Dim RowOtherGWOCI As DataGridViewRow
 
-            ' Any exception stops the filling silently, and rows added before it stay in the grid.
+            ' Any exception stops the filling and returns False, and rows added before it stay in the grid.
             Try
 
                 If clsExtended.IsDBNumberNull(numWriteOff.Text) <> 0 Or clsExtended.IsDBNumberNull(numWriteOffTax.Text) <> 0 Then
@@ -215,6 +215,7 @@ Partial Public Class clsWDisposalGainLoss
                     End With
                 End If
 
+                gf_InitializeOCIResult = True
 
             Catch ex As Exception
 
@@ -333,7 +334,7 @@ Partial Public Class clsWDisposalGainLoss
                     "' AND       Fin_Period_Code < '" & Replace(cboPeriod.Text("Fin_Period_Code"), "'", "''") & _
                     "' AND       Fin_Year_Code = (SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK)                        WHERE Fin_Period_Code = '" & Replace(cboPeriod.Text("Fin_Period_Code"), "'", "''") & _
                     "') AND       Fin_Quater_Code < (SELECT Fin_Quater_Code FROM M_Period WITH (NOLOCK)                          WHERE Fin_Period_Code = '" & Replace(cboPeriod.Text("Fin_Period_Code"), "'", "''") & _
-                    "') GROUP BY M_Period.Fin_Year_Code, M_Period.Fin_Quater_Code"
+                    "') GROUP BY M_Period.Fin_Year_Code, M_Period.Fin_Quater_Code ORDER BY MAX(Fin_Period_Code) DESC"
 
                     ds = clsConnection.gf_ExecuteDataset(sSqlcmd)
 
@@ -443,7 +444,7 @@ Partial Public Class clsWDisposalGainLoss
 
         ''' <summary>
         ''' Runs the journal listing procedure for the selected group, entity, period and account,
-        ''' and shows the result as a report. Errors are swallowed.
+        ''' and shows the result as a report. Errors are shown in a message box.
         ''' </summary>
         Public Sub gf_ProcessReport(ByRef ErrorProvider As ErrorProvider, _
                                     ByRef Rpt_Container As Rpt_Container, _
@@ -458,7 +459,7 @@ Partial Public Class clsWDisposalGainLoss
                 Dim ds As DataSet
 
                 ' Every parameter is typed Int while its value comes from lookup text, so a
-                ' non-numeric code fails at execution. The exception is swallowed and no report
+                ' non-numeric code fails at execution. The exception is shown and no report
                 ' appears.
                 Dim GroupCode, InvestingCompany, EntityCode, Fin_Period_Code, Fin_Coa_Code As SqlParameter
                 Dim SQLCmd As String
@@ -509,7 +510,7 @@ Partial Public Class clsWDisposalGainLoss
 
 
             Catch ex As Exception
-
+                gclsError.gf_ErrorHandler(ex, True)
             End Try
 
         End Sub
@@ -543,6 +544,8 @@ Partial Public Class clsWDisposalGainLoss
                 dcOCIPercentage = (1 - dcPercentage) * 100
 
                 numOCIPercentage.Text = CStr(clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(dcOCIPercentage)))
+
+                gf_InitializeOCIPercentage = True
 
 
             Catch ex As Exception
