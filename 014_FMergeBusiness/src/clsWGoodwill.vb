@@ -508,7 +508,8 @@ Public Class clsWGoodwill
                         & "                       WHERE Fin_Period_Code = '" & cboPeriod.Text("Fin_Period_Code") & "') AND " _
                         & "      Fin_Quater_Code < (SELECT Fin_Quater_Code FROM M_Period WITH (NOLOCK) " _
                         & "                         WHERE Fin_Period_Code = '" & cboPeriod.Text("Fin_Period_Code") & "') " _
-                        & "GROUP BY M_Period.Fin_Year_Code, M_Period.Fin_Quater_Code"
+                        & "GROUP BY M_Period.Fin_Year_Code, M_Period.Fin_Quater_Code " _
+                        & "ORDER BY MAX(Fin_Period_Code) DESC"
 
                 dsPreviousPeriod = gf_ExecuteDataset(strSQL)
 
@@ -755,7 +756,9 @@ Public Class clsWGoodwill
                                          ByRef numDebit As FMerge_TextBox, _
                                          ByRef numCredit As FMerge_TextBox, _
                                          ByRef numGoodwillForexAmt As Double) As Boolean
+        Dim intStartRows As Integer = dgResult.RowCount
         Try
+            gf_Generate_Journal = True
 
 
             Dim numGoodwillAmt As Double
@@ -882,6 +885,11 @@ Public Class clsWGoodwill
             numCredit.Text = FormatNumber(numCredit.Text, False)
 
         Catch ex As Exception
+            While dgResult.RowCount > intStartRows
+                dgResult.Rows.RemoveAt(dgResult.RowCount - 1)
+            End While
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
