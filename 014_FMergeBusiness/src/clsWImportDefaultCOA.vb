@@ -9,9 +9,10 @@ Public Class clsWImportDefaultCOA
 
     Public Function gf_ImportDefaultChartOfAccount(ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef ProgressBar As ProgressBar) As Boolean
         Try
-            ' The success message appears only when ImportLevelFour returns True. On failure it
-            ' has already reported its own error.
-            If ImportLevelFour(txtLocation, ProgressBar) Then
+            ' The success message appears only when all four levels import in order. On failure
+            ' the failing level has already reported its own error.
+            If ImportLevelOne(txtLocation, ProgressBar) AndAlso ImportLevelTwo(txtLocation, ProgressBar) AndAlso ImportLevelThree(txtLocation, ProgressBar) AndAlso ImportLevelFour(txtLocation, ProgressBar) Then
+                gf_ImportDefaultChartOfAccount = True
                 gclsError.gf_ErrorHandler("Import Successfully", MessageBoxButtons.OK, MessageBoxIcon.Information, True)
 
             End If
@@ -29,8 +30,8 @@ Public Class clsWImportDefaultCOA
             Dim sGroupCodePara As SqlParameter, sCOALevelOneCodePara As SqlParameter, sDescriptionPara As SqlParameter
             Dim sProcedureName As String
             Dim i As Integer
-            ' Starts as True, so an empty worksheet still counts as success. Only an exception
-            ' below turns it False.
+            ' Starts as True, so an empty worksheet still counts as success. Only an unreadable
+            ' workbook or an exception below turns it False.
             ImportLevelOne = True
             ProgressBar.Value = 0
             dsBRSPara = New DataSet
@@ -53,6 +54,8 @@ Public Class clsWImportDefaultCOA
                         ProgressBar.Increment(1)
                     Next
                 End With
+            Else
+                ImportLevelOne = False
             End If
         Catch ex As Exception
             ImportLevelOne = False
@@ -100,6 +103,8 @@ Public Class clsWImportDefaultCOA
                         ProgressBar.Increment(1)
                     Next
                 End With
+            Else
+                ImportLevelTwo = False
             End If
 
         Catch ex As Exception
@@ -145,6 +150,8 @@ Public Class clsWImportDefaultCOA
                         ProgressBar.Increment(1)
                     Next
                 End With
+            Else
+                ImportLevelThree = False
             End If
         Catch ex As Exception
             ImportLevelThree = False
@@ -203,6 +210,8 @@ Public Class clsWImportDefaultCOA
                         ProgressBar.Increment(1)
                     Next
                 End With
+            Else
+                ImportLevelFour = False
             End If
         Catch ex As Exception
             ImportLevelFour = False
@@ -215,8 +224,8 @@ Public Class clsWImportDefaultCOA
     ''' reports the error and returns False.
     ''' </summary>
     Private Function ExcelConnection(ByRef strLocation As String, ByRef lDataset As DataSet, ByVal sType As String) As Boolean
+        Dim cn As System.Data.OleDb.OleDbConnection = Nothing
         Try
-            Dim cn As System.Data.OleDb.OleDbConnection
             Dim cmd As System.Data.OleDb.OleDbCommand
             Dim da As System.Data.OleDb.OleDbDataAdapter
             Dim strProviderString As String
@@ -267,6 +276,8 @@ Public Class clsWImportDefaultCOA
         Catch ex As Exception
             ExcelConnection = False
             gclsError.gf_ErrorHandler(ex, True)
+        Finally
+            If cn IsNot Nothing Then cn.Close()
         End Try
 
 
