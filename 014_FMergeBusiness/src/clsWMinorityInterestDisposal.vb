@@ -130,7 +130,7 @@ Public Class clsWMinorityInterestDisposal
 
                 Select Case dgDisposalII.Rows.Item(i).Cells("Type").Value
                     Case "PL"
-                        If Not (dgDisposalII.Rows(i).Cells("Fin_COA_Code").Value = 52) Then
+                        If Not (dgDisposalII.Rows(i).Cells("COA_LevelOne_Code").Value = 52) Then
                             numTotalInvestment += dgDisposalII.Rows.Item(i).Cells("Debit").Value - dgDisposalII.Rows.Item(i).Cells("Credit").Value
                         End If
                 End Select
@@ -393,8 +393,8 @@ Public Class clsWMinorityInterestDisposal
         dtExchange = dsExchange.Tables(0)
         'Extract all the amount
         If dtExchange.Rows.Count > 0 Then
-            numDebit = dtExchange.Rows.Item(0).Item("Debit")
-            numCredit = dtExchange.Rows.Item(0).Item("Credit")
+            numDebit = IsDBNumberNull(dtExchange.Rows.Item(0).Item("Debit"))
+            numCredit = IsDBNumberNull(dtExchange.Rows.Item(0).Item("Credit"))
         End If
 
         dtExchange = Nothing
