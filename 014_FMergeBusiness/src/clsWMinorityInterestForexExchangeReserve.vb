@@ -126,15 +126,14 @@ Public Class clsWMinorityInterestForexExchangeReserve
             ' Brought-forward balance times ratio times the closing-rate gap, for example 10000 *
             ' 0.3 * (4.2 - 4.0) = 600.
             dblBfwdForex = (dblBfwdForex * numPercentage) * (CDbl(numAddClosingRate.Text) - CDbl(numTBClosingRate.Text))
-            ' Adds the ratio share of the profit-and-loss movement since acquisition, valued at
-            ' the gap between the closing and average rates, onto the acquisition profit-and-loss
-            ' total.
-            dblForex += ((dblCfwdForex - dblForex) * numPercentage) * (CDbl(numAddClosingRate.Text) - CDbl(numAddAvrRate.Text))
+            ' Takes the ratio share of the profit-and-loss movement since acquisition, valued at
+            ' the gap between the closing and average rates.
+            dblForex = ((dblCfwdForex - dblForex) * numPercentage) * (CDbl(numAddClosingRate.Text) - CDbl(numAddAvrRate.Text))
 
             dblForex += dblBfwdForex
 
             ' Accumulated Translation Exchange Reserve
-            If dblBfwdForex <> 0 Then
+            If dblForex <> 0 Then
                 dgResult.Rows.Add(1)
                 With dgResult.Rows(dgResult.RowCount - 1)
                     .Cells(0).Value = cboMinorityInterest.Text("COA_Code")
@@ -169,7 +168,7 @@ Public Class clsWMinorityInterestForexExchangeReserve
 
 
             'Exchange Reserve
-            If dblBfwdForex <> 0 Then
+            If dblForex <> 0 Then
                 dgResult.Rows.Add(1)
                 With dgResult.Rows(dgResult.RowCount - 1)
                     .Cells(0).Value = cboExchangeReserve.Text("COA_Code")
@@ -206,6 +205,7 @@ Public Class clsWMinorityInterestForexExchangeReserve
             Next
 
             numDebit.Text = FormatNumber(numDebit.Text, False) : numCredit.Text = FormatNumber(numCredit.Text, False)
+            Return True
 
         Catch ex As Exception
 
