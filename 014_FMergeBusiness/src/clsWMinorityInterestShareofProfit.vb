@@ -316,9 +316,10 @@ Public Class clsWMinorityInterestShareofProfit
 
             numDebit.Text = FormatNumber(numDebit.Text, False)
             numCredit.Text = FormatNumber(numCredit.Text, False)
+            gf_Generate_Journal = True
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
@@ -554,7 +555,7 @@ Public Class clsWMinorityInterestShareofProfit
 
                                     Else 'Negative MI BS, Credit and add
                                         If IsDBNumberNull(.Rows(iResult).Cells("Credit").Value) > 0 Then
-                                            If dblMIB - .Rows(iResult).Cells("Credit").Value + .Rows(iResult).Cells("Credit").Value > 0 Then 'Insert Profit entry to net profit loss
+                                            If dblMIB + .Rows(iResult).Cells("Credit").Value > 0 Then 'Insert Profit entry to net profit loss
 
                                                 strMsg1 = clsError.resourcesError.GetString("RestrictMIShare1") & " " & FormatNumber(dblMIB, False) & " " & clsError.resourcesError.GetString("RestrictMIShare2") & " " & _
                                                          .Rows(iResult).Cells("Credit").Value & " " & clsError.resourcesError.GetString("RestrictMIShare3") & " " & txtMIBalance.Text & "."
