@@ -158,6 +158,7 @@ Public Class clsWPiecemealAcquisitionGoodwill
                                         ByRef chkEnable As CheckBox, ByRef sEntityCode As String, ByRef numOriMIAmt As Double, _
                                         ByRef numAmountTransferEquity As Double) As Boolean
         Try
+            gf_Generate_Journal = True
             Dim numMIGoodwillAmt As Double = 0
             Dim numMIPecentage As Double = 0
             ' Both outputs are reset first. The consolidation path then sees no transfer
@@ -395,7 +396,8 @@ Public Class clsWPiecemealAcquisitionGoodwill
             End With
 
         Catch ex As Exception
-
+            gf_Generate_Journal = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
@@ -449,6 +451,7 @@ Public Class clsWPiecemealAcquisitionGoodwill
 
 
         Try
+            gf_SaveGoodwill = True
             Dim prmFin_GoodwillType As New SqlParameter("@Fin_GoodwillType", SqlDbType.NVarChar, 100)
             Dim prmFin_Period_Code As New SqlParameter("@Fin_Period_Code", SqlDbType.Int)
             Dim prmGroupCode As New SqlParameter("@GroupCode", SqlDbType.Int)
@@ -635,7 +638,9 @@ Public Class clsWPiecemealAcquisitionGoodwill
             End With
 
         Catch ex As Exception
+            gf_SaveGoodwill = False
             gf_RollbackTrans()
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -1548,6 +1553,7 @@ Public Class clsWPiecemealAcquisitionGoodwill
             txtNetAmount.TextAlign = HorizontalAlignment.Right
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
