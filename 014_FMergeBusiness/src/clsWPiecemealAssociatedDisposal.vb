@@ -425,7 +425,7 @@ Public Class clsWPiecemealAssociatedDisposal
 
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -642,7 +642,7 @@ Public Class clsWPiecemealAssociatedDisposal
             numGainLossDisposal = numGainLossDisposal + IsDBNumberNull(txtResultOCI.Text)
             txtDisposalGroup.Text = FormatNumber(numGainLossDisposal, False)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
