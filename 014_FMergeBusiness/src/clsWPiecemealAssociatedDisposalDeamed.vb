@@ -57,7 +57,7 @@ Public Class clsWPiecemealAssociatedDisposalDeamed
                 ddisposecost = ddisposecost * -1
             End If
             If dpriorCost < 0 Then
-                dpriorCost = dpriorCost * 1
+                dpriorCost = dpriorCost * -1
             End If
 
 
@@ -246,6 +246,7 @@ Public Class clsWPiecemealAssociatedDisposalDeamed
                                   numGainOnDisp, _
                                   numDisposalProceed, _
                                   dTotal, numLessCostInv)
+            Return True
 
 
         Catch ex As Exception
