@@ -396,7 +396,7 @@ Public Class clsWPiecemealDisposalGainLoss
                         ' rows with both debit and credit zero are skipped.
                         numResidual = Math.Round(dtDisposal.Rows(i).Item("Debit") - dtDisposal.Rows(i).Item("Credit"), 0)
                         For count = 0 To dgAcquisition.Rows.Count - 1
-                            If dgAcquisition.Rows(count).Cells("Fin_COA_Code").Value = dtDisposal.Rows(i).Item("Fin_COA_Code") Then
+                            If dgAcquisition.Rows(count).Cells("Fin_COA_Code").Tag = dtDisposal.Rows(i).Item("Fin_COA_Code") Then
                                 If IsDBNumberNull(dgAcquisition.Rows(count).Cells("Debit").Value) <> 0 Or _
                                     IsDBNumberNull(dgAcquisition.Rows(count).Cells("Credit").Value) <> 0 Then
 
@@ -406,7 +406,7 @@ Public Class clsWPiecemealDisposalGainLoss
                         Next
                         numResidual = numResidual * numPercentage
                         numNewRevaluationReserve += numResidual
-                        numPostAcq += Math.Round(numNewRevaluationReserve, 0)
+                        numPostAcq += Math.Round(numResidual, 0)
                         If numResidual <> 0 Then
                             .Rows.Add(1)
                             drowResult = .Rows(.RowCount - 1)
@@ -510,8 +510,9 @@ Public Class clsWPiecemealDisposalGainLoss
                     End If
 
                     ' This step is skipped only when the post-acquisition total and the
-                    ' revaluation reserve are both zero or cancel exactly.
-                    If numPostAcquisition + numNewRevaluationReserve <> 0 Then
+                    ' revaluation reserve are both zero or cancel exactly and no amortised
+                    ' amount is posted.
+                    If numPostAcquisition + numNewRevaluationReserve <> 0 OrElse IsDBNumberNull(numAmortised.Text) > 0 Then
                         'Disposal Associate
                         numPostAcquisition = numPostAcquisition * numPercentage + IsDBNumberNull(numAmortised.Text) + numNewRevaluationReserve
                         .Rows.Add(1)
@@ -792,6 +793,7 @@ Public Class clsWPiecemealDisposalGainLoss
                 txtAcceretion.Text = FormatNumber(numDisposalBalance, False)
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
     ''' <summary>
