@@ -15,6 +15,7 @@ Public Class clsWPiecemealMinorityInterestDisposal
                 .WhereClause = "WHERE GroupCode = '" & Replace(gCompanyCode, "'", "''") & "' AND COA_LevelOne_Code IN (10)"
                 .ReturnValue = "Description"
             End With
+            gf_IntializeForm = True
 
         Catch ex As Exception
 
@@ -235,7 +236,7 @@ Public Class clsWPiecemealMinorityInterestDisposal
             With dgDisposalIII
                 For intCtr As Integer = 0 To .Rows.Count - 1
                     If System.Math.Round(.Rows.Item(intCtr).Cells("Debit").Value - .Rows.Item(intCtr).Cells("Credit").Value, 0) = 0 Then
-                        Exit For
+                        Continue For
                     End If
                     numMIPct = System.Math.Round(.Rows.Item(intCtr).Cells("Debit").Value - .Rows.Item(intCtr).Cells("Credit").Value, 0) * CDbl(numPercentage)
                     If numMIPct <> 0 Then
@@ -349,7 +350,7 @@ Public Class clsWPiecemealMinorityInterestDisposal
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
 
