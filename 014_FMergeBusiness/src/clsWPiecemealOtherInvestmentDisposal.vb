@@ -48,8 +48,8 @@ Public Class clsWPiecemealOtherInvestmentDisposal
     End Function
     ''' <summary>
     ''' Builds the disposal journal in dgResult and returns the group gain or loss in
-    ''' numGainLossDisposal. Any exception is swallowed with no message. The ByRef outputs then keep
-    ''' whatever was set before the failure.
+    ''' numGainLossDisposal. Any exception is reported through the error handler. dgResult is then
+    ''' cleared and numGainLossDisposal is set to 0.
     ''' </summary>
     Public Function gf_Generate_Journal(ByRef dgAcquisitionII As DrateTix.FMerge_DataGridViewEntry, _
                                         ByRef dgJournalII As DrateTix.FMerge_DataGridViewEntry, _
@@ -65,7 +65,7 @@ Public Class clsWPiecemealOtherInvestmentDisposal
             Dim dsRetainedEarning As DataSet, dsInvestment As DataSet, dsExchange As DataSet
             Dim dCommonEquityTotal As Double, dExchangeTotal As Double, dInvestmentTotal As Double
             ' All number boxes are read with CDbl, so an empty or non-numeric box throws and ends
-            ' the method silently.
+            ' the method.
             Dim dInvestmentCost As Double = CDbl(numInvestmentCost.Text)
             Dim lRow As DataGridViewRow, nRow As DataGridViewRow
             Dim mRow As DataGridViewRow, xRow As DataGridViewRow
@@ -264,6 +264,9 @@ Public Class clsWPiecemealOtherInvestmentDisposal
                 End With
             End If
         Catch ex As Exception
+            dgResult.Rows.Clear()
+            numGainLossDisposal = 0
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -456,7 +459,8 @@ Public Class clsWPiecemealOtherInvestmentDisposal
 
     ''' <summary>
     ''' Totals, per account, the lines of every journal ticked in dgSelectResult into dgResult. It
-    ''' then nets each account to a single side. Errors are swallowed and nothing is returned.
+    ''' then nets each account to a single side. Errors are reported, dgResult is cleared and
+    ''' nothing is returned.
     ''' </summary>
     Public Function gf_Journal(ByRef dgSelectResult As DrateTix.FMerge_DataGridViewEntry, _
                                   ByRef dgResult As DrateTix.FMerge_DataGridViewEntry)
@@ -524,12 +528,15 @@ Public Class clsWPiecemealOtherInvestmentDisposal
                     ' stops the listing.
                     dRowCount = dgSelectResult.Rows(dLoop).Cells("Fin_JournalCode").Value
                     dsJournal = gf_RetrieveJournalRecord(dRowCount)
+                    ' A failed retrieval has already been reported there.
+                    If dsJournal Is Nothing Then dgResult.Rows.Clear() : Exit Function
                     If dsJournal.Tables(0).Rows.Count > 0 Then
                         For i = 0 To dsJournal.Tables(0).Rows.Count - 1
-                            ' Until a selected journal has returned lines, each of its lines
-                            ' becomes its own row with no merging. Local Debit and Credit fill
-                            ' both the forex and the hidden local columns.
-                            If dNum = 0 Then
+                            ' Only the first line of all selected journals becomes a row
+                            ' directly. Later lines merge into a row with the same account.
+                            ' Local Debit and Credit fill both the forex and the hidden local
+                            ' columns.
+                            If dNum = 0 AndAlso dgResult.Rows.Count = 0 Then
                                 With dgResult
                                     .Rows.Add(1)
                                     Dim xRow As DataGridViewRow
@@ -603,7 +610,8 @@ Public Class clsWPiecemealOtherInvestmentDisposal
 
             Exit Function
         Catch ex As Exception
-
+            dgResult.Rows.Clear()
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
