@@ -327,7 +327,7 @@ Public Class clsWPostAcqProfit
                 For intRow As Integer = 0 To .Rows.Count - 1
                     Select Case .Rows(intRow).Cells("COA_LevelOne_Code").Value
                         Case "55"
-                            numGoodwill += Math.Round(.Rows(intRow).Cells("Debit").Value - .Rows(intRow).Cells("Credit").Value, 0)
+                            numGoodwill += Math.Round(CDbl(IsDBNumberNull(.Rows(intRow).Cells("Debit").Value)) - CDbl(IsDBNumberNull(.Rows(intRow).Cells("Credit").Value)), 0)
                     End Select
                 Next
             End With
@@ -457,8 +457,8 @@ Public Class clsWPostAcqProfit
                 Exit Function
             End If
 
-            ' The pickers are used only to hold dates. If no disposal row is selected, dtpTrxDate2
-            ' keeps the date and time it was created with. A date outside the picker's range, or
+            ' The pickers are used only to hold dates. If no disposal row is selected, the
+            ' function returns False. A date outside the picker's range, or
             ' an empty Trx_Date, throws and ends in False.
             Dim dtpTrxDate As New DateTimePicker
             Dim dtpTrxDate2 As New DateTimePicker
@@ -474,14 +474,21 @@ Public Class clsWPostAcqProfit
                 Next
             End With
 
+            Dim blnDisposalFound As Boolean = False
             With dgDisposalI
                 For intRow As Integer = 0 To .RowCount - 1
                     If .Rows(intRow).Cells("Select").Value Then
                         dtpTrxDate2.Value = .Rows(intRow).Cells("Trx_Date").Value
+                        blnDisposalFound = True
                         Exit For
                     End If
                 Next
             End With
+
+            If Not blnDisposalFound Then
+                gf_DisposalAcqIsSameYear = False
+                Exit Function
+            End If
 
 
             Dim dsTemp As New DataSet
@@ -492,7 +499,7 @@ Public Class clsWPostAcqProfit
             ' Style 106 round-trips StartDate and EndDate through text, dropping their time parts.
             ' BETWEEN includes both ends.
             strSQL = "SELECT Fin_Year_Code FROM M_Year WITH (NOLOCK) WHERE GroupCode = '" & gCompanyCode & _
-                     "' AND CONVERT(DATETIME, CONVERT(CHAR(35), '" & dtpTrxDate.Value & _
+                     "' AND CONVERT(DATETIME, CONVERT(CHAR(35), '" & dtpTrxDate.Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & _
                      "', 106)) BETWEEN CONVERT(DATETIME, CONVERT(CHAR(35), StartDate, 106)) AND CONVERT(DATETIME, CONVERT(CHAR(35), EndDate, 106))"
 
             dsTemp = clsConnection.gf_ExecuteDataset(strSQL)
@@ -516,7 +523,7 @@ Public Class clsWPostAcqProfit
             End With
 
             strSQL = "SELECT Fin_Year_Code FROM M_Year WITH (NOLOCK) WHERE GroupCode = '" & gCompanyCode & _
-                     "' AND CONVERT(DATETIME, CONVERT(CHAR(35), '" & dtpTrxDate2.Value & _
+                     "' AND CONVERT(DATETIME, CONVERT(CHAR(35), '" & dtpTrxDate2.Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & _
                      "', 106)) BETWEEN CONVERT(DATETIME, CONVERT(CHAR(35), StartDate, 106)) AND CONVERT(DATETIME, CONVERT(CHAR(35), EndDate, 106))"
 
             dsTemp = clsConnection.gf_ExecuteDataset(strSQL)
