@@ -535,7 +535,7 @@ Public Class clsJournalEntryTemplate
                     With .Rows(iRow)
 
                         'Validate chart of account
-                        If Not clsExtended.IsDBNumberNothing(.Cells(0).Tag) = 0 Then
+                        If Not clsExtended.IsDBNumberNothing(.Cells(0).Tag) = 0 AndAlso .Cells.Count > 6 Then
 
                             'Validate Business Segmentation
                             If pclsJournal.gf_CheckDSUncUna(dsCOA, .Cells(0).Tag, 4, True) = True Then
