@@ -77,7 +77,7 @@ Public Class clsJournalEntryAddSgmtTemplate
             Call pclsJournalEntryAddSgmt.gf_IntializeForm(cboSegmentationType)
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
