@@ -56,7 +56,7 @@ Public Class clsCommonUseCode
                                      "     M_Entity_Details_Industries.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code" & _
                                      " WHERE M_Industries.GroupCode = '" & GroupId & "' AND " & _
                                      "       M_Entity_Main.Fin_Entity_Main_Code ='" & Replace(cboEntity.Text("FIn_Entity_Main_Code"), "'", "''") & "'" & _
-                                     " UNION ALL" & _
+                                     " UNION" & _
                                      " SELECT Fin_IndustriesCode, Description FROM M_Industries WITH (NOLOCK)" & _
                                      " WHERE Fin_IndustriesCode = (SELECT AdjustmentIndustry FROM M_GroupProfile_Extra WITH (NOLOCK)" & _
                                      "                             WHERE GroupCode = '" & GroupId & "')" & _
@@ -84,7 +84,7 @@ Public Class clsCommonUseCode
                                      "     M_Entity_Details_Country_Location.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code" & _
                                      " WHERE M_Entity_Main.Group_Code='" & GroupId & "' AND " & _
                                      "       M_Entity_Main.Fin_Entity_Main_Code ='" & Replace(cboEntity.Text("FIn_Entity_Main_Code"), "'", "''") & "'" & _
-                                     " UNION ALL " & _
+                                     " UNION " & _
                                      "SELECT Fin_CountryCode, Description FROM M_Country WITH (NOLOCK)" & _
                                      " WHERE Fin_CountryCode = (SELECT AdjustmentCountry FROM M_GroupProfile_Extra WITH (NOLOCK)" & _
                                      "                          WHERE GroupCode = '" & GroupId & "')" & _
@@ -112,7 +112,7 @@ Public Class clsCommonUseCode
                                      "     M_Entity_Details_Country_Assets.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code" & _
                                      " WHERE M_Entity_Main.Group_Code='" & GroupId & "' AND " & _
                                      "       M_Entity_Main.Fin_Entity_Main_Code ='" & Replace(cboEntity.Text("FIn_Entity_Main_Code"), "'", "''") & "'" & _
-                                     " UNION ALL" & _
+                                     " UNION" & _
                                      " SELECT Fin_CountryCode, Description FROM M_Country WITH (NOLOCK)" & _
                                      " WHERE Fin_CountryCode = (SELECT AdjustmentCountry FROM M_GroupProfile_Extra WITH (NOLOCK)" & _
                                      "                          WHERE GroupCode = '" & GroupId & "')" & _

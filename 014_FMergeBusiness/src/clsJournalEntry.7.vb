@@ -47,7 +47,7 @@ Partial Public Class clsJournalEntry
                                    "     M_Entity_Details_Industries.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                    "WHERE M_Industries.GroupCode = '" & gCompanyCode & "' AND " & _
                                    "      M_Entity_Main.Fin_Entity_Main_Code ='" & Replace(cboEntity.Text("FIn_Entity_Main_Code"), "'", "''") & "' " & _
-                                   "UNION ALL " & _
+                                   "UNION " & _
                                    "SELECT Fin_IndustriesCode, Description FROM M_Industries WITH (NOLOCK) " & _
                                    "WHERE Fin_IndustriesCode = (SELECT AdjustmentIndustry" & _
                                    "                            FROM M_GroupProfile_Extra WITH (NOLOCK)" & _
@@ -89,7 +89,7 @@ Partial Public Class clsJournalEntry
                                      "     M_Entity_Details_Country_Location.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                      "WHERE M_Entity_Main.Group_Code='" & gCompanyCode & "' AND " & _
                                      "      M_Entity_Main.Fin_Entity_Main_Code ='" & Replace(cboEntity.Text("FIn_Entity_Main_Code"), "'", "''") & "' " & _
-                                     "UNION ALL " & _
+                                     "UNION " & _
                                      "SELECT Fin_CountryCode, Description FROM M_Country WITH (NOLOCK)" & _
                                      " WHERE Fin_CountryCode = (SELECT AdjustmentCountry" & _
                                      "                          FROM M_GroupProfile_Extra WITH (NOLOCK)" & _
@@ -131,7 +131,7 @@ Partial Public Class clsJournalEntry
                                       "     M_Entity_Details_Country_Assets.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                       "WHERE M_Entity_Main.Group_Code='" & gCompanyCode & "' AND " & _
                                       "      M_Entity_Main.Fin_Entity_Main_Code ='" & Replace(cboEntity.Text("FIn_Entity_Main_Code"), "'", "''") & "' " & _
-                                      "UNION ALL " & _
+                                      "UNION " & _
                                       "SELECT Fin_CountryCode, Description FROM M_Country WITH (NOLOCK) WHERE Fin_CountryCode = (SELECT AdjustmentCountry" & _
                                       "                          FROM M_GroupProfile_Extra WITH (NOLOCK)" & _
                                       "                          WHERE GroupCode = '" & gCompanyCode & "') ORDER BY Description"

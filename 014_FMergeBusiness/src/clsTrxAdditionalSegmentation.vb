@@ -1726,10 +1726,10 @@ Public Class clsTrxAdditionalSegmentation
                                "     M_Entity_Details_Industries.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "WHERE M_Industries.GroupCode = '" & gCompanyCode & "' AND " & _
                                "      M_Entity_Main.Fin_Entity_Main_Code ='" & cboEntity.Text("FIn_Entity_Main_Code") & "' " & _
-                               "UNION ALL " & _
+                               "UNION " & _
                                "SELECT Fin_IndustriesCode, Description FROM M_Industries WITH (NOLOCK) WHERE Fin_IndustriesCode = (SELECT AdjustmentIndustry FROM M_GroupProfile_Extra WITH (NOLOCK) " & _
                                "                            WHERE GroupCode = '" & gCompanyCode & "') " & _
-                               "UNION ALL SELECT Fin_IndustriesCode, Description FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Industries WITH (NOLOCK) ON " & _
+                               "UNION SELECT Fin_IndustriesCode, Description FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Industries WITH (NOLOCK) ON " & _
                                "     M_GroupProfile_Extra.UnallocatedIndustry = M_Industries.Fin_IndustriesCode " & _
                                "WHERE M_GroupProfile_Extra.GroupCode = '" & gCompanyCode & "' " & _
                                "ORDER BY Description"
@@ -1779,10 +1779,10 @@ Public Class clsTrxAdditionalSegmentation
                                "     M_Entity_Details_Country_Location.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "WHERE M_Entity_Main.Group_Code='" & gCompanyCode & "' AND " & _
                                "      M_Entity_Main.Fin_Entity_Main_Code ='" & cboEntity.Text("FIn_Entity_Main_Code") & "' " & _
-                               "UNION ALL " & _
+                               "UNION " & _
                                "SELECT Fin_CountryCode, Description FROM M_Country WITH (NOLOCK) WHERE Fin_CountryCode = (SELECT AdjustmentCountry FROM M_GroupProfile_Extra WITH (NOLOCK) " & _
                                "                         WHERE GroupCode = '" & gCompanyCode & "') " & _
-                               "UNION ALL SELECT Fin_CountryCode, Description FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Country WITH (NOLOCK) ON " & _
+                               "UNION SELECT Fin_CountryCode, Description FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Country WITH (NOLOCK) ON " & _
                                "     M_GroupProfile_Extra.UnallocatedCountry = M_Country.Fin_CountryCode " & _
                                "WHERE M_GroupProfile_Extra.GroupCode = '" & gCompanyCode & "' " & _
                                "ORDER BY Description"
@@ -1832,10 +1832,10 @@ Public Class clsTrxAdditionalSegmentation
                                "     M_Entity_Details_Country_Assets.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "WHERE M_Entity_Main.Group_Code='" & gCompanyCode & "' AND " & _
                                "      M_Entity_Main.Fin_Entity_Main_Code ='" & cboEntity.Text("FIn_Entity_Main_Code") & "' " & _
-                               "UNION ALL " & _
+                               "UNION " & _
                                "SELECT Fin_CountryCode, Description FROM M_Country WITH (NOLOCK) WHERE Fin_CountryCode = (SELECT AdjustmentCountry FROM M_GroupProfile_Extra WITH (NOLOCK) " & _
                                "                         WHERE GroupCode = '" & gCompanyCode & "') " & _
-                               "UNION ALL SELECT Fin_CountryCode, Description FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Country WITH (NOLOCK) ON " & _
+                               "UNION SELECT Fin_CountryCode, Description FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Country WITH (NOLOCK) ON " & _
                                "     M_GroupProfile_Extra.UnallocatedCountry = M_Country.Fin_CountryCode " & _
                                "WHERE M_GroupProfile_Extra.GroupCode = '" & gCompanyCode & "' " & _
                                "ORDER BY Description"
