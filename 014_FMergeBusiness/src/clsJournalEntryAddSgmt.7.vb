@@ -439,6 +439,7 @@ Partial Public Class clsJournalEntryAddSgmt
 
             Call gf_AutoNumber("JournalAudit", txtJournalNo, "", "", False)
 
+            Return True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
