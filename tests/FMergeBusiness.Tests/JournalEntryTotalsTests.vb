@@ -20,4 +20,20 @@ Public Class JournalEntryTotalsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SegmentJournalTotalsCountEachRowThatHasAnAccountWhateverTheFirstRowHolds()
+        Using dg As New DrateTix.FMerge_DataGridViewEntry, txtDebit As New DrateTix.FMerge_TextBox, txtCredit As New DrateTix.FMerge_TextBox, txtDiff As New DrateTix.FMerge_TextBox,
+              txtDr As New DrateTix.FMerge_TextBox, txtCr As New DrateTix.FMerge_TextBox, txtBal As New DrateTix.FMerge_TextBox
+            For Each sName As String In {"Account", "Description", "Debit", "Credit", "Rate", "ForexDebit", "ForexCredit"}
+                dg.Columns.Add(sName, sName)
+            Next
+            dg.Rows.Add("", "", 5, 5, 1, 5, 5)
+            dg.Rows.Add("A1", "", 100, 0, 1, 60, 0)
+
+            Call New clsJournalEntryAddSgmt().gf_TotalDebitCreditAddSgmt(dg, txtDebit, txtCredit, txtDiff, txtDr, txtCr, txtBal)
+            Assert.Equal(100.0, CDbl(txtDiff.Text))
+            Assert.Equal(60.0, CDbl(txtBal.Text))
+        End Using
+    End Sub
+
 End Class
