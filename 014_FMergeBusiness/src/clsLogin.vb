@@ -598,7 +598,7 @@ gf_NetworkCount_ErrHandler:
 gf_NetworkVersion_ErrorHandler:
     End Function
 
-    Private Function CompareVersion(ByVal sLeft As String, ByVal sRight As String) As Integer
+    Public Shared Function CompareVersion(ByVal sLeft As String, ByVal sRight As String) As Integer
         Dim arrLeft As String() = If(sLeft, "").Split("."c)
         Dim arrRight As String() = If(sRight, "").Split("."c)
         Dim iLeft, iRight As Long

@@ -240,9 +240,9 @@ Partial Public Class clsUFormatImportXML
 
                 If strNewVersion <> "" Then
 
-                    ' Versions compare as strings, character by character, not part by part as
-                    ' numbers; for example "3.5.1" > "3.5.0", so that backup is rejected.
-                    If strOldVersion > strNewVersion Then
+                    ' Versions compare part by part as numbers; for example "3.5.1" > "3.5.0",
+                    ' so that backup is rejected.
+                    If clsLogin.CompareVersion(strOldVersion, strNewVersion) > 0 Then
 
                         gclsError.gf_ErrorHandler("BackUpFileHighErr", MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
                         ' Tells the caller to keep the file at this path instead of deleting it.
