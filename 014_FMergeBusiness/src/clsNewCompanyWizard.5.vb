@@ -174,6 +174,7 @@ Partial Public Class clsNewCompanyWizard
                         prmCOA_LevelThree_Code.Value = .Rows(index).Item("COA_LevelThree_Code")
                         prmDescription.Value = .Rows(index).Item("Description")
                         prmFinCOA_LevelTwo_Code.Value = pf_getFinCOALevelTwoCode(.Rows(index).Item("COA_LevelTwo_Code").ToString, .Rows(index).Item("LevelTwoDescription").ToString.Replace("'", "''"), sGroupCode)
+                        If prmFinCOA_LevelTwo_Code.Value Is Nothing Then Return False
                         prmLoginID.Value = gLoginId
                         prmFinCOA_LevelThree_CodeReturn.Direction = ParameterDirection.Output
 
@@ -250,6 +251,7 @@ Partial Public Class clsNewCompanyWizard
                             prmCOACode.Value = .Rows(index).Item("COA_Code")
                             prmDescription.Value = .Rows(index).Item("Description")
                             prmFinCOALevelThree.Value = pf_getFinCOALevelThreeCode(.Rows(index).Item("COA_LevelThree_Code"), .Rows(index).Item("COALevelThreeDesc").ToString.Replace("'", "''"), sGroupCode)
+                            If prmFinCOALevelThree.Value Is Nothing Then Return False
                             prmFinSubCategoryCode.Value = pf_getFinCashFlowSubCatCode(.Rows(index).Item("SubCategoryCode"), .Rows(index).Item("SubCategoryDesc").ToString.Replace("'", "''"), sGroupCode)
                             prmFinCashFlowCode.Value = ""
                             prmFinScheduleNineCode.Value = .Rows(index).Item("Schedule_Nine")
@@ -338,7 +340,7 @@ Partial Public Class clsNewCompanyWizard
             Return sCOALevelTwoCode
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
-            Return "0"
+            Return Nothing
         End Try
     End Function
 
@@ -357,7 +359,7 @@ Partial Public Class clsNewCompanyWizard
             Return sCOALevelThreeCode
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
-            Return "0"
+            Return Nothing
         End Try
     End Function
 
