@@ -163,8 +163,8 @@ Public Class clsTrxDisSegAssets
             End With
             ' The balances are re-formatted after the arithmetic, which leaves plain numbers in
             ' the boxes.
-            txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text), False)
-            txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text), False)
+            txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text))
+            txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text))
         Catch ex As Exception
             RetrieveCountry = Nothing
             gclsError.gf_ErrorHandler(ex, True)

@@ -167,8 +167,8 @@ Public Class clsTrxDisSegCustomer
 
                 End If
             End With
-            txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text), False)
-            txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text), False)
+            txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text))
+            txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text))
             RetrieveCountry = dsData
         Catch ex As Exception
             RetrieveCountry = Nothing
@@ -198,8 +198,8 @@ Public Class clsTrxDisSegCustomer
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            dgvDetails.Rows(iRowIndex).Cells("Debit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportDebit")), False)
-                            dgvDetails.Rows(iRowIndex).Cells("Credit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportCredit")), False)
+                            dgvDetails.Rows(iRowIndex).Cells("Debit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportDebit")))
+                            dgvDetails.Rows(iRowIndex).Cells("Credit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportCredit")))
                         Else
                             dgvDetails.Rows(iRowIndex).Cells("Debit").Value = 0
                             dgvDetails.Rows(iRowIndex).Cells("Credit").Value = 0

@@ -146,8 +146,8 @@ Public Class clsTrxDisSegIndustries
             End With
             ' The subtraction writes unformatted Double text, so both boxes are formatted again
             ' here.
-            txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text), False)
-            txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text), False)
+            txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text))
+            txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text))
         Catch Ex As Exception
             RetrieveCountry = Nothing
             gclsError.gf_ErrorHandler(Ex, True)
