@@ -165,6 +165,7 @@ Public Class clsTrxDisSegAssets
             ' the boxes.
             txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text))
             txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text))
+            RetrieveCountry = dSet
         Catch ex As Exception
             RetrieveCountry = Nothing
             gclsError.gf_ErrorHandler(ex, True)
@@ -216,6 +217,7 @@ Public Class clsTrxDisSegAssets
     Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sImportRate As String) As Boolean
         Try
             Call SaveImportRecord(sImportCode, dgvDetails, sImportRate)
+            gf_SaveRecord = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try

@@ -148,6 +148,7 @@ Public Class clsTrxDisSegIndustries
             ' here.
             txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text))
             txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text))
+            RetrieveCountry = dSource
         Catch Ex As Exception
             RetrieveCountry = Nothing
             gclsError.gf_ErrorHandler(Ex, True)
