@@ -153,7 +153,7 @@ Public Class clsTrxCOAMapDetailsIndustries
             ' name.
             dgvIndustry.Columns("Fin_IndustriesCode").Visible = False
             dgvIndustry.Columns("Description").ReadOnly = True
-            dgvIndustry.Columns("Description").HeaderText = "Country"
+            dgvIndustry.Columns("Description").HeaderText = "Industry"
 
             'retrieve Default if any
             pf_RetrieveDefaultBusinessSegment(sCOAMapCode, subEntityCode, dgvIndustry)
