@@ -116,7 +116,7 @@ Public Class clsTrxDisSegIndustries
             ' again on save.
             dgvDetails.Columns("Fin_IndustriesCode").Visible = False
             dgvDetails.Columns("Description").ReadOnly = True
-            dgvDetails.Columns("Description").HeaderText = "Country"
+            dgvDetails.Columns("Description").HeaderText = "Industry"
             ' The lock is decided from the balance passed in, before the saved allocations are
             ' subtracted. A side whose balance is already zero cannot be edited.
             If CDbl(txtDbBalance.Text) = 0 Then
