@@ -158,4 +158,15 @@ Public Class BusinessRulesTests
         Assert.Equal(1500.25, xlSaved.Cells(2, 2).Value)
     End Sub
 
+    <Fact>
+    Public Sub COAMappingIsRefusedWhileTheRateBoxIsEmpty()
+        ' An entity with no currency row leaves the rate box empty.
+        Dim txtCurRate As New DrateTix.FMerge_NumberBox
+        Dim ErrorProvider As New ErrorProvider
+        Using New MessageBoxCloser
+            Assert.False(New clsTrxCOAMap().gf_Validate(ErrorProvider, txtCurRate, New DrateTix.FMerge_DataGridViewEntry))
+        End Using
+        Assert.Equal(clsError.resourcesError.GetString("InvalidForex"), ErrorProvider.GetError(txtCurRate))
+    End Sub
+
 End Class
