@@ -92,15 +92,16 @@ Partial Public Class clsTrxGoodwillScheduleMain
 
             If decTotalDiff_PL <> 0 Then
                 ' The pre-acquisition row is added only when the total is not zero.
+                ' Reads the first returned row. If no record comes back, the indexing throws
+                ' before the row is added and the handler below reports it.
+                dsResult = pclsChartOfAccount.gf_RetrieveRecord(CurrentPLPreAcq, "All")
+                Dim drPLPreAcq As DataRow = dsResult.Tables(0).Rows(0)
                 dgResult.Rows.Add(1)
                 drRowResult = dgResult.Rows(dgResult.Rows.Count - 2)
-                ' Reads the first returned row. If no record comes back, the indexing throws
-                ' and the handler below reports it.
-                dsResult = pclsChartOfAccount.gf_RetrieveRecord(CurrentPLPreAcq, "All")
 
                 With drRowResult
-                    .Cells(0).Value = dsResult.Tables(0).Rows(0).Item("COA_Code")
-                    .Cells(1).Value = dsResult.Tables(0).Rows(0).Item("Description")
+                    .Cells(0).Value = drPLPreAcq.Item("COA_Code")
+                    .Cells(1).Value = drPLPreAcq.Item("Description")
                     .Cells(0).Tag = CurrentPLPreAcq
                     .Cells(1).Tag = CurrentPLPreAcq
 

@@ -204,14 +204,15 @@ Partial Public Class clsTrxGoodwillScheduleMain
                 ' pass, after every row exists.
                 If dblTotal_SaleofRightBuilding <> 0 Or dblTotal_PreAcqProfit <> 0 Then
                     Dim ds As DataSet
-                    ' Rows(0) is read with no count check, so an empty lookup throws. The handler
-                    ' then receives the error with the grid only partly built.
+                    ' Rows(0) is read with no count check, so an empty lookup throws before the
+                    ' row is added. The handler then receives the error.
                     ds = pclsChartOfAccount.gf_RetrieveRecord(CurrentPLPreAcq, "All")
+                    Dim drPLPreAcq As DataRow = ds.Tables(0).Rows(0)
                     dgResult.Rows.Add(1)
                     drow = dgResult.Rows(dgResult.Rows.Count - 2)
                     With drow
-                        .Cells(0).Value = ds.Tables(0).Rows(0)("COA_Code")
-                        .Cells(1).Value = ds.Tables(0).Rows(0)("Description")
+                        .Cells(0).Value = drPLPreAcq("COA_Code")
+                        .Cells(1).Value = drPLPreAcq("Description")
                         .Cells(0).Tag = CurrentPLPreAcq
                         .Cells(1).Tag = CurrentPLPreAcq
                         .Cells(2).Value = 0

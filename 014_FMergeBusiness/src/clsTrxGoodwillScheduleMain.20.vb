@@ -93,14 +93,15 @@ Partial Public Class clsTrxGoodwillScheduleMain
                 If dblCurrentPL <> 0 Then
                     Dim dsPL As DataSet
 
-                    ' If no chart-of-accounts record exists, Rows(0) throws and the Catch below
-                    ' handles it.
+                    ' If no chart-of-accounts record exists, Rows(0) throws before the row is
+                    ' added and the Catch below handles it.
                     dsPL = pclsChartOfAccount.gf_RetrieveRecord(CurrentPLPreAcq, "All")
+                    Dim drPLPreAcq As DataRow = dsPL.Tables(0).Rows(0)
 
                     CType(dgResult, DataGridView).Rows.Add(1)
                     drDR = CType(dgResult, DataGridView).Rows(CType(dgResult, DataGridView).Rows.Count - 2)
-                    drDR.Cells(0).Value = dsPL.Tables(0).Rows(0).Item("COA_Code")
-                    drDR.Cells(1).Value = dsPL.Tables(0).Rows(0).Item("Description")
+                    drDR.Cells(0).Value = drPLPreAcq.Item("COA_Code")
+                    drDR.Cells(1).Value = drPLPreAcq.Item("Description")
                     drDR.Cells(0).Tag = CurrentPLPreAcq
                     drDR.Cells(1).Tag = CurrentPLPreAcq
                     ' This is a placeholder. The loop after the exchange-difference step sets the
