@@ -168,10 +168,11 @@ Partial Public Class clsTrxGoodwillScheduleMain
             ' have succeeded.
             gf_CommitTrans()
         Catch ex As Exception
-            ' Any exception is absorbed here. The caller sees only False, and the whole
+            ' Any exception is shown here. The caller sees False, and the whole
             ' transaction is rolled back.
             gf_SaveGoodwill = False
             gf_RollbackTrans()
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
