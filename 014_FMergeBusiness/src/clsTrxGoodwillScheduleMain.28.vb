@@ -40,6 +40,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
             ' The grid is cleared before the result is checked, so it stays empty when no table or
             ' no rows come back.
             dgTB1.Rows.Clear()
+            numTB1ClosingRate.Text = gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
+            numTB1AvrRate.Text = gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
 
             With dsAssociate_TB
                 If .Tables.Count > 0 Then
@@ -82,13 +84,13 @@ Partial Public Class clsTrxGoodwillScheduleMain
                             ' Each qualifying BS row overwrites the closing rate, so the last one
                             ' in numeric COA_Code order wins. Rows whose level-one code is 50, 51,
                             ' 52, 55 or 56 never set it. If no row qualifies, the box keeps
-                            ' whatever it held before this call.
+                            ' the zero it was reset to.
                             If dtAssociate_TB.Rows(i).Item("Type") = "BS" And (dtAssociate_TB.Rows(i).Item("COA_LevelOne_Code") <> 50 And dtAssociate_TB.Rows(i).Item("COA_LevelOne_Code") <> 51 And dtAssociate_TB.Rows(i).Item("COA_LevelOne_Code") <> 52 And dtAssociate_TB.Rows(i).Item("COA_LevelOne_Code") <> 55 And dtAssociate_TB.Rows(i).Item("COA_LevelOne_Code") <> 56) Then
                                 numTB1ClosingRate.Text = gf_NumBoxFormatNumber(Format(IsDBNumberNull(dtAssociate_TB.Rows(i).Item("Forex_Rate")), FinmergeExRateDecimalFormat))
                             End If
 
                             ' The average rate comes from the last PL row in the same way. With no
-                            ' PL rows the box is left unchanged.
+                            ' PL rows the box keeps the zero it was reset to.
                             If dtAssociate_TB.Rows(i).Item("Type") = "PL" Then
                                 numTB1AvrRate.Text = gf_NumBoxFormatNumber(Format(IsDBNumberNull(dtAssociate_TB.Rows(i).Item("Forex_Rate")), FinmergeExRateDecimalFormat))
                             End If
@@ -120,6 +122,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
             dsAssociate_TB = clsConnection.gf_ExecuteDataset(sSQLCmd)
 
             dgTB2.Rows.Clear()
+            numTB2ClosingRate.Text = gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
+            numTB2AvrRate.Text = gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
 
             With dsAssociate_TB
                 If .Tables.Count > 0 Then

@@ -64,6 +64,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
             ' The grid is cleared even when the query returns no rows, so lines from an earlier
             ' record do not stay on screen.
             dgTB1.Rows.Clear()
+            numTB1ClosingRate.Text = Format(0, FinmergeExRateDecimalFormat)
+            numTB1AvrRate.Text = Format(0, FinmergeExRateDecimalFormat)
 
             With dsSub3
 
@@ -102,13 +104,13 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                 ' The closing rate comes from the last BS row, in COA_Code order,
                                 ' whose level-one code is not 50, 51, 52, 55 or 56. Every match
                                 ' overwrites the box, so the last one wins. If no row matches, the
-                                ' box keeps whatever it showed before.
+                                ' box keeps the zero it was reset to.
                                 If (.Rows(i).Item("Type") = "BS") And (.Rows(i).Item("COA_LevelOne_Code") <> 50) And (.Rows(i).Item("COA_LevelOne_Code") <> 51) And (.Rows(i).Item("COA_LevelOne_Code") <> 52) And (.Rows(i).Item("COA_LevelOne_Code") <> 55) And (.Rows(i).Item("COA_LevelOne_Code") <> 56) Then
                                     numTB1ClosingRate.Text = Format(clsExtended.IsDBNumberNull(.Rows(i).Item("Forex_Rate")), FinmergeExRateDecimalFormat)
                                 End If
 
                                 ' The average rate comes from the last PL row in the same order.
-                                ' If there is no PL row, the box is not reset.
+                                ' If there is no PL row, the box keeps the zero it was reset to.
                                 If (.Rows(i).Item("Type") = "PL") Then
                                     numTB1AvrRate.Text = Format(clsExtended.IsDBNumberNull(.Rows(i).Item("Forex_Rate")), FinmergeExRateDecimalFormat)
                                 End If
@@ -143,6 +145,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
             dsSub3 = clsConnection.gf_ExecuteDataset(sSQL)
             ' Cleared for the same reason as the first grid.
             dgTB2.Rows.Clear()
+            numTB2ClosingRate.Text = Format(0, FinmergeExRateDecimalFormat)
+            numTB2AvrRate.Text = Format(0, FinmergeExRateDecimalFormat)
             With dsSub3
 
                 If .Tables.Count > 0 Then

@@ -42,6 +42,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
             ' Cleared before loading so a reload does not append. It is cleared even when the
             ' query returns no rows, which leaves the grid empty.
             dgTB1.Rows.Clear()
+            numTB1ClosingRate.Text = gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
+            numTB1AvrRate.Text = gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
             With ds
                 If .Tables.Count > 0 Then
                     With .Tables(0)
@@ -78,7 +80,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                 ' Only balance sheet rows outside level-one codes 50, 51, 52, 55
                                 ' and 56 set the closing rate. Each matching row overwrites the
                                 ' box, so the last such row in COA order wins. If none match, the
-                                ' box keeps whatever text it had.
+                                ' box keeps the zero it was reset to.
                                 If .Rows(i)("Type") = "BS" And _
                                     (.Rows(i)("COA_LevelOne_Code") <> 50 And _
                                      .Rows(i)("COA_LevelOne_Code") <> 51 And _
@@ -88,7 +90,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                 End If
 
                                 ' Every PL row overwrites the average rate, so the last PL row
-                                ' wins. Without PL rows the box is left unchanged.
+                                ' wins. Without PL rows the box keeps its zero.
                                 If .Rows(i)("Type") = "PL" Then
                                     numTB1AvrRate.Text = gf_NumBoxFormatNumber(Format(IsDBNumberNull(.Rows(i)("Forex_Rate")), FinmergeExRateDecimalFormat))
                                 End If
@@ -118,6 +120,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
             ds = clsConnection.gf_ExecuteDataset(SQLstr)
             ' Cleared before loading, as with dgTB1, and left empty when there are no rows.
             dgTB2.Rows.Clear()
+            numTB2ClosingRate.Text = gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
+            numTB2AvrRate.Text = gf_NumBoxFormatNumber(Format(0, FinmergeExRateDecimalFormat))
             With ds
                 If .Tables.Count > 0 Then
                     With .Tables(0)

@@ -16,8 +16,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
     ''' <summary>
     ''' Fills dgTB1 with the AddDisposal detail lines and dgTB2 with the TB lines of one goodwill
     ''' code, sets each grid's rate boxes and debit/credit totals, then builds the results from both
-    ''' grids. If a query returns no rows, its grid stays empty, its rate boxes keep their earlier
-    ''' text and its totals show 0.
+    ''' grids. If a query returns no rows, its grid stays empty and its rate boxes and totals show
+    ''' 0.
     ''' </summary>
     Private Sub gf_RetrieveSub8Record(ByRef sFinGoodwillCode As Integer, _
                                         ByRef dgResult5 As FMerge_DataGridViewEntry, _
@@ -71,6 +71,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
 
             'Clear datagridview
             dgTB1.Rows.Clear()
+            numTB1ClosingRate.Text = Format(0, FinmergeExRateDecimalFormat)
+            numTB1AvrRate.Text = Format(0, FinmergeExRateDecimalFormat)
 
             'Assign value to datatgridviewentry
             With dsTB1
@@ -142,6 +144,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
 
             'Clear datagridview
             dgTB2.Rows.Clear()
+            numTB2ClosingRate.Text = Format(0, FinmergeExRateDecimalFormat)
+            numTB2AvrRate.Text = Format(0, FinmergeExRateDecimalFormat)
 
             'Assign value to datatgridviewentry
             With dsTB1
