@@ -96,4 +96,50 @@ Public Class GoodwillScheduleRulesTests
         Assert.Equal(clsError.resourcesError.GetString("InvalidPercentage"), ep.GetError(cboPercentage))
     End Sub
 
+    ''' <summary>A goodwill type lookup set to the type with the given code.</summary>
+    Private Shared Function NewTypeLookUp(ByVal sCode As String) As FMerge_LookUp
+        Dim dt As New DataTable
+        dt.Columns.Add("code") : dt.Columns.Add("Description")
+        dt.Rows.Add(sCode, "Type")
+        Return New FMerge_LookUp With {.LookupDataBinding = dt, .ReturnValue = "Description", .Text = "Type"}
+    End Function
+
+    <Fact>
+    Public Sub ResultLineIsRecomputedWithoutRateAndOnTheUnroundedTrialBalance()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Dim dg As New FMerge_DataGridViewEntry With {.AllowUserToAddRows = False}
+        For Each sName As String In New String() {"FinCOACode", "PTB_Amount", "PrevTB_Amount", "PieceTB_Amount", "TB_Amount", "Rate", "PRate", "PARate", "CurRate", "CurARate", "Percentage", "Amount"}
+            dg.Columns.Add(sName, sName)
+        Next
+        ' A minority interest P&L line whose rate is not entered yet.
+        dg.Rows.Add("Sales", 1000, Nothing, Nothing, 400, "", Nothing, Nothing, Nothing, Nothing, 0.5, Nothing)
+        Call New clsTrxGoodwillScheduleMain().ForexComputationResult(dg, 0, NewTypeLookUp("W_ComputationMinorityInterestPL"))
+        Assert.Equal("0", CStr(dg.Rows(0).Cells("Amount").Value))
+
+        ' ((1 - 1) x (2 - 1) - (1,000.50 - 1) x (3 - 1)) x 1 = -1,999.
+        dg.Rows.Add("Sales", Nothing, 1, 1, 1000.5, Nothing, 2, 1, 3, 1, 1, Nothing)
+        Call New clsTrxGoodwillScheduleMain().ForexComputationResult(dg, 1, NewTypeLookUp("W_ComputationMIExchangeReservePMAcqTB"), False)
+        Assert.Equal("-1,999", CStr(dg.Rows(1).Cells("Amount").Value))
+    End Sub
+
+    <Fact>
+    Public Sub AcquisitionTotalTakesEveryLineWithAnAccount()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Dim dg As New FMerge_DataGridViewEntry With {.AllowUserToAddRows = False}
+        For iCol As Integer = 0 To 6
+            dg.Columns.Add("C" & iCol, "C" & iCol)
+        Next
+        ' The first line has no account yet; the second one has.
+        dg.Rows.Add("", "", 0, 0, 0, 100, "Result")
+        dg.Rows.Add("1001", "Share capital", 0, 0, 0, 250, "Result")
+        Dim txtPAcquisition As New FMerge_NumberBox
+
+        Call New clsTrxGoodwillScheduleMain().gf_TotalDebitCredit(NewTypeLookUp("W_DisposalGainLoss"), New FMerge_LookUp, dg, txtPAcquisition, New FMerge_NumberBox, New FMerge_NumberBox, _
+            New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox, _
+            New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_TextBox, New FMerge_TextBox, New FMerge_TextBox, _
+            New RadioButton, New RadioButton, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_TextBox, New FMerge_NumberBox)
+
+        Assert.Equal("250.00", txtPAcquisition.Text)
+    End Sub
+
 End Class
