@@ -1221,6 +1221,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
 
             End With
 
+            gf_ReversalInitialize = True
         Catch ex As Exception
             gf_ReversalInitialize = False
         End Try
