@@ -1,0 +1,63 @@
+Imports DrateTix
+
+''' <summary>
+''' The reversal journal schedule totals its result grid row by row, and the piecemeal disposal of
+''' a minority interest takes every disposal line into its journal.
+''' </summary>
+Public Class JournalGenerationTests
+
+    Private Shared Function NewLookUp(ByVal sFinCOACode As String) As FMerge_LookUp
+        Dim dt As New DataTable
+        For Each sName As String In {"Fin_COA_Code", "COA_Code", "Description"}
+            dt.Columns.Add(sName)
+        Next
+        dt.Rows.Add(sFinCOACode, "2500", "Noncontrolling interest")
+        Dim cbo As New FMerge_LookUp With {.LookupDataBinding = dt, .ReturnValue = "Description"}
+        cbo.ReturnID(sFinCOACode, "Fin_COA_Code")
+        Return cbo
+    End Function
+
+    Private Shared Function NewGrid(ByVal aNames() As String) As FMerge_DataGridViewEntry
+        Dim dg As New FMerge_DataGridViewEntry With {.AllowUserToAddRows = False}
+        For Each sName As String In aNames
+            dg.Columns.Add(sName, sName)
+        Next
+        Return dg
+    End Function
+
+    <Fact>
+    Public Sub NetOfTheChosenAccountCountsEachRowThatHasAnAccountWhateverTheFirstRowHolds()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Dim dg As FMerge_DataGridViewEntry = NewGrid({"AccCode", "FinCOACode", "Debit", "Credit"})
+        For Each aLine As Object() In {New Object() {"", "77", 5, 0}, New Object() {"2500", "77", 100, 0}, New Object() {"2500", "77", 0, 30}}
+            dg.Rows(dg.Rows.Add(aLine)).Cells("FinCOACode").Tag = aLine(1)
+        Next
+        Dim txtMI As New FMerge_NumberBox
+
+        Call New clsTrxReversalJournalScheduleMain().gf_TotalDebitCredit(New FMerge_LookUp, dg, NewLookUp("77"), txtMI, New FMerge_LookUp, New FMerge_NumberBox, _
+                                                                         New FMerge_LookUp, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox)
+        Assert.Equal(70.0, CDbl(txtMI.Text))
+    End Sub
+
+    <Fact>
+    Public Sub MinorityInterestDisposalJournalTakesTheLinesAfterABalancedOne()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Dim dgDisposal As FMerge_DataGridViewEntry = NewGrid({"Fin_COA_Code", "Description", "Debit", "Credit", "Type", "COA_LevelOne_Code"})
+        For Each aLine As Object() In {New Object() {"1100", "Cash", 100, 0, "BS", 10}, New Object() {"1200", "Bank", 0, 0, "BS", 10}, New Object() {"1300", "Stock", 50, 0, "BS", 10}}
+            dgDisposal.Rows(dgDisposal.Rows.Add(aLine)).Cells("Fin_COA_Code").Tag = aLine(0)
+        Next
+        Dim dgResult As FMerge_DataGridViewEntry = NewGrid({"Fin_COA_Code", "Description", "Forex_Debit", "Forex_Credit", "Rate", "Debit", "Credit", "Type", "COA_LevelOne_Code"})
+        Dim txtDebit As New FMerge_TextBox, txtCredit As New FMerge_TextBox
+        Dim numPercentage, numMIAmt, numMIRate, numMIForexAmt As Double, intMICOACode As Integer
+
+        ' 40% of the 100 and 50 lines is credited, and the noncontrolling interest takes the 60 debit.
+        Call New clsWPiecemealMinorityInterestDisposal().gf_Generate_JournalDips(NewGrid({}), dgResult, NewLookUp("77"), New FMerge_NumberBox, New FMerge_NumberBox, _
+                                                                                New FMerge_NumberBox With {.Text = "1"}, txtDebit, txtCredit, New FMerge_LookUp With {.Text = "40"}, dgDisposal, _
+                                                                                numPercentage, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, "W_PiecemealMinorityInterestDisposal", _
+                                                                                New FMerge_LookUp, New FMerge_NumberBox)
+        Assert.Equal(3, dgResult.Rows.Count)
+        Assert.Equal(60.0, CDbl(txtDebit.Text))
+        Assert.Equal(60.0, CDbl(txtCredit.Text))
+    End Sub
+
+End Class
