@@ -43,9 +43,8 @@ Partial Public Class clsTrxGoodwillScheduleMain
             Select Case sType
                 Case "W_AcquisitionGoodwill", "W_AssociatedGoodwill", "W_AcquisitionGoodwill_PreSubsiShares", "W_AssociatedGoodwill_PMAcq"
                     For i = 0 To dgResult.Rows.Count - 1
-                        ' The gate checks the first row's first cell on every pass, so an empty
-                        ' first row leaves the total at 0 whatever the other rows hold.
-                        If CStr(dgResult.Rows(0).Cells(0).Value) > "" Then
+                        ' Only rows whose first cell holds an account are summed.
+                        If CStr(dgResult.Rows(i).Cells(0).Value) > "" Then
                             If Not dgResult.Rows(i).Cells(5).Value Is Nothing And Not IsDBNull(dgResult.Rows(i).Cells(5).Value) Then
                                 dblAmount = dblAmount + clsExtended.IsDBNumberNull(dgResult.Rows(i).Cells(5).Value)
                             End If
@@ -72,7 +71,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     End If
 
                     For i = 0 To dgResult.Rows.Count - 1
-                        If CStr(dgResult.Rows(0).Cells(0).Value) > "" Then
+                        If CStr(dgResult.Rows(i).Cells(0).Value) > "" Then
                             If Not dgResult.Rows(i).Cells(4).Value Is Nothing And Not IsDBNull(dgResult.Rows(i).Cells(4).Value) Then
                                 dblAmount = dblAmount + clsExtended.IsDBNumberNull(dgResult.Rows(i).Cells(4).Value)
                             End If
@@ -107,7 +106,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     End If
 
                     For i = 0 To dgResult.Rows.Count - 1
-                        If CStr(dgResult.Rows(0).Cells(0).Value) > "" Then
+                        If CStr(dgResult.Rows(i).Cells(0).Value) > "" Then
                             If Not dgResult.Rows(i).Cells(5).Value Is Nothing And Not IsDBNull(dgResult.Rows(i).Cells(5).Value) Then
                                 dblAmount = dblAmount + clsExtended.IsDBNumberNull(dgResult.Rows(i).Cells(5).Value)
                             End If
@@ -123,7 +122,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     End If
                 Case "W_MinorityInterestDisposal", "W_ComputationMIPnLForPMAcqTB"
                     For i = 0 To dgResult.Rows.Count - 1
-                        If CStr(dgResult.Rows(0).Cells(0).Value) > "" Then
+                        If CStr(dgResult.Rows(i).Cells(0).Value) > "" Then
                             If Not dgResult.Rows(i).Cells(5).Value Is Nothing And Not IsDBNull(dgResult.Rows(i).Cells(5).Value) Then
                                 dblAmount = dblAmount + clsExtended.IsDBNumberNull(dgResult.Rows(i).Cells(5).Value)
                             End If
@@ -132,7 +131,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     txtMI.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(dblAmount))
                 Case "W_PiecemealMinorityInterestDisposal", "W_PiecemealMIDisposalChangeStatus"
                     For i = 0 To dgResult.Rows.Count - 1
-                        If CStr(dgResult.Rows(0).Cells(0).Value) > "" Then
+                        If CStr(dgResult.Rows(i).Cells(0).Value) > "" Then
                             If Not dgResult.Rows(i).Cells(4).Value Is Nothing And Not IsDBNull(dgResult.Rows(i).Cells(4).Value) Then
                                 dblAmount = dblAmount + clsExtended.IsDBNumberNull(dgResult.Rows(i).Cells(4).Value)
                             End If
@@ -148,7 +147,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                 Case "W_ComputationMinorityInterestPL"
                     With dgResult8
                         For i = 0 To .Rows.Count - 1
-                            If CStr(.Rows(0).Cells(0).Value) > "" Then
+                            If CStr(.Rows(i).Cells(0).Value) > "" Then
                                 If Not .Rows(i).Cells(6).Value Is Nothing And Not IsDBNull(.Rows(i).Cells(6).Value) Then
                                     If CStr(.Rows(i).Cells(0).Value) > "" Then
                                         dblAmount = dblAmount + clsExtended.IsDBNumberNull(.Rows(i).Cells(6).Value)
@@ -174,7 +173,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     ' The exchange reserve adds two grids: column 6 of dgResult3 and column 7 of
                     ' dgResult4.
                     For i = 0 To dgResult3.Rows.Count - 1
-                        If CStr(dgResult3.Rows(0).Cells(0).Value) > "" Then
+                        If CStr(dgResult3.Rows(i).Cells(0).Value) > "" Then
                             If Not dgResult3.Rows(i).Cells(6).Value Is Nothing And Not IsDBNull(dgResult3.Rows(i).Cells(6).Value) Then
                                 dblAmount = dblAmount + clsExtended.IsDBNumberNull(dgResult3.Rows(i).Cells(6).Value)
                             End If
@@ -182,7 +181,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     Next
 
                     For i = 0 To dgResult4.Rows.Count - 1
-                        If CStr(dgResult4.Rows(0).Cells(0).Value) > "" Then
+                        If CStr(dgResult4.Rows(i).Cells(0).Value) > "" Then
                             If Not dgResult4.Rows(i).Cells(7).Value Is Nothing And Not IsDBNull(dgResult4.Rows(i).Cells(7).Value) Then
                                 dblAmount = dblAmount + clsExtended.IsDBNumberNull(dgResult4.Rows(i).Cells(7).Value)
                             End If
@@ -193,7 +192,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                 Case "W_ComputationMIExchangeReservePMAcqTB"
                     ' This type reads different columns: 7 of dgResult3 and 10 of dgResult4.
                     For i = 0 To dgResult3.Rows.Count - 1
-                        If CStr(dgResult3.Rows(0).Cells(0).Value) > "" Then
+                        If CStr(dgResult3.Rows(i).Cells(0).Value) > "" Then
                             If Not dgResult3.Rows(i).Cells(7).Value Is Nothing And Not IsDBNull(dgResult3.Rows(i).Cells(7).Value) Then
                                 dblAmount = dblAmount + clsExtended.IsDBNumberNull(dgResult3.Rows(i).Cells(7).Value)
                             End If
@@ -201,7 +200,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     Next
 
                     For i = 0 To dgResult4.Rows.Count - 1
-                        If CStr(dgResult4.Rows(0).Cells(0).Value) > "" Then
+                        If CStr(dgResult4.Rows(i).Cells(0).Value) > "" Then
                             If Not dgResult4.Rows(i).Cells(10).Value Is Nothing And Not IsDBNull(dgResult4.Rows(i).Cells(10).Value) Then
                                 dblAmount = dblAmount + clsExtended.IsDBNumberNull(dgResult4.Rows(i).Cells(10).Value)
                             End If
@@ -221,7 +220,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
 
                     With dgResult5
                         For i = 0 To .Rows.Count - 1
-                            If CStr(.Rows(0).Cells(0).Value) > "" Then
+                            If CStr(.Rows(i).Cells(0).Value) > "" Then
                                 If Not .Rows(i).Cells(5).Value Is Nothing And Not IsDBNull(.Rows(i).Cells(5).Value) Then
                                     ' Only rows whose AccCode tag equals that COA code are added.
                                     ' Both grids feed the same total.
@@ -235,7 +234,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
 
                     With dgResult6
                         For i = 0 To .Rows.Count - 1
-                            If CStr(.Rows(0).Cells(0).Value) > "" Then
+                            If CStr(.Rows(i).Cells(0).Value) > "" Then
                                 If Not .Rows(i).Cells(5).Value Is Nothing And Not IsDBNull(.Rows(i).Cells(5).Value) Then
                                     If clsExtended.IsDBStrNull(.Rows(i).Cells("AccCode").Tag) = strCAECode Then
                                         dblAmount = dblAmount + clsExtended.IsDBNumberNull(.Rows(i).Cells(5).Value)
