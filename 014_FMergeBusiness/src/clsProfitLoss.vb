@@ -906,6 +906,7 @@ Public Class clsProfitLoss
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, ds, sReportTitle, strDSname, strRptFileName, sGroupName, sYear))
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1005,6 +1006,7 @@ Public Class clsProfitLoss
             End If
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1102,6 +1104,7 @@ Public Class clsProfitLoss
             End If
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1199,6 +1202,7 @@ Public Class clsProfitLoss
                 gclsReport.gf_ExecuteReport(True, rptViewer, ds, sReportTitle, strDSname, strRptFileName, sGroupName, pgTransactionYearType & " " & cboFromPeriod.Text)
             End If
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1321,6 +1325,7 @@ Public Class clsProfitLoss
                 gclsReport.gf_ExecuteReport(True, rptViewer, ds, sReportTitle, strDSname, strRptFileName, sGroupName, pgTransactionYearType & " " & cboFromPeriod.Text)
             End If
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1436,6 +1441,7 @@ Public Class clsProfitLoss
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, ds, sReportTitle, strDSname, strRptFileName, sGroupName, pgTransactionYearType & " " & cboFromPeriod.Text))
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1576,6 +1582,7 @@ Public Class clsProfitLoss
 
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1682,6 +1689,7 @@ Public Class clsProfitLoss
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, ds, sReportTitle, strDSname, strRptFileName, sGroupName, sYear))
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1795,6 +1803,7 @@ Public Class clsProfitLoss
             End If
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1902,6 +1911,7 @@ Public Class clsProfitLoss
             End If
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -2023,6 +2033,7 @@ Public Class clsProfitLoss
 
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -2768,6 +2779,7 @@ Public Class clsProfitLoss
 
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
