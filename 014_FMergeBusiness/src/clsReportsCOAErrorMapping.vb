@@ -461,8 +461,15 @@ Public Class clsReportsCOAErrorMapping
             Dim ObjExcel As New Microsoft.Office.Interop.Excel.Application
             Dim objsheet As Microsoft.Office.Interop.Excel.Worksheet
             ' The path must match the one the export writes to. If the folder check above failed,
-            ' nothing was exported and this Open throws into the outer Catch.
-            Dim objWorkBook As Microsoft.Office.Interop.Excel.Workbook = ObjExcel.Workbooks.Open(sLocation & "\" & sFileName & ".xls")
+            ' nothing was exported and this Open fails: Excel is ended and the error goes to the
+            ' outer Catch.
+            Dim objWorkBook As Microsoft.Office.Interop.Excel.Workbook
+            Try
+                objWorkBook = ObjExcel.Workbooks.Open(sLocation & "\" & sFileName & ".xls")
+            Catch
+                clsExtended.gf_KillExcelProcess(ObjExcel, objWorkBook)
+                Throw
+            End Try
             ObjExcel.Visible = False
 
             Try
