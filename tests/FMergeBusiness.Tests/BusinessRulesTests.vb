@@ -169,4 +169,56 @@ Public Class BusinessRulesTests
         Assert.Equal(clsError.resourcesError.GetString("InvalidForex"), ErrorProvider.GetError(txtCurRate))
     End Sub
 
+    <Fact>
+    Public Sub ReportSettingsFileIsWrittenAgainAfterADamagedOne()
+        Dim sFile As String = Path.Combine(NewFolder(), "FMerge_Rpt_Config.XML")
+        File.WriteAllText(sFile, "<NewDataSet><M_ReportSetting_Main>")
+        clsRptFormSetting.sRptDSPath = sFile
+
+        Assert.False(clsRptFormSetting.gf_initializeDataSet())
+        clsRptFormSetting.gf_SaveDataSet()
+        Assert.True(clsRptFormSetting.gf_initializeDataSet())
+    End Sub
+
+    <Fact>
+    Public Sub ReportSettingsKeepOneRowAControl()
+        clsRptFormSetting.sRptDSPath = Path.Combine(NewFolder(), "FMerge_Rpt_Config.XML")
+        Assert.True(clsRptFormSetting.gf_initializeDataSet())
+        gCompanyCode = "1"
+        Dim cboEntity As New DrateTix.FMerge_LookUp With {.Name = "cboEntity"}
+        Dim cboLevel As New DrateTix.FMerge_LookUp With {.Name = "cboLevel"}
+        Dim chkRemoveZero As New CheckBox With {.Name = "chkRemoveZero"}
+        Dim chkAllTB As New CheckBox With {.Name = "chkAllTB"}
+
+        clsRptFormSetting.gs_Save_Rpt_Reports_TB("Rpt_Reports_TB", cboEntity, cboLevel, chkRemoveZero, Nothing)
+        clsRptFormSetting.gs_Save_Rpt_EquityMovRate("Rpt_EquityMovRate", chkRemoveZero, cboEntity, chkAllTB, cboLevel)
+
+        Dim dtMain As DataTable = clsRptFormSetting.gf_retrieveDataSetTable(True)
+        Assert.Equal(3, dtMain.Select(clsRptFormSetting.gf_FilterText("Rpt_Reports_TB")).Length)
+        Assert.Equal(4, dtMain.Select(clsRptFormSetting.gf_FilterText("Rpt_EquityMovRate")).Length)
+    End Sub
+
+    <Fact>
+    Public Sub ListingReportLookupHidesItsColumnAndHeadsTheCode()
+        Dim pclsSelectListingReport As New clsSelectListingReport
+        Dim fldHide As Reflection.FieldInfo = GetType(clsSelectListingReport).GetField("SparameterHideColumn", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim dt As New DataTable
+        dt.Columns.Add("Fin_Entity_Main_Code") : dt.Columns.Add("Code") : dt.Columns.Add("Description")
+        dt.Rows.Add("1", "E001", "Entity One")
+        Using cboEntity As New DrateTix.FMerge_LookUp
+            AddHandler cboEntity.DataCompleteBinding, AddressOf pclsSelectListingReport.CtrlDropDown_DataCompeteBinding
+            cboEntity.LookupDataBinding = dt
+            fldHide.SetValue(pclsSelectListingReport, "Fin_Entity_Main_Code")
+            cboEntity.gf_LoadData()
+            Assert.False(cboEntity.frmLookUpDGV.dgvLookUp.Columns("Fin_Entity_Main_Code").Visible)
+            Assert.Equal("Code", cboEntity.frmLookUpDGV.dgvLookUp.Columns(1).HeaderText)
+
+            ' The hide column of another parameter's lookup, which this list lacks.
+            fldHide.SetValue(pclsSelectListingReport, "Fin_Period_Code")
+            cboEntity.LookupDataBinding = dt
+            Assert.Equal(1, cboEntity.gf_LoadData().Rows.Count)
+            Assert.Equal("Code", cboEntity.frmLookUpDGV.dgvLookUp.Columns(1).HeaderText)
+        End Using
+    End Sub
+
 End Class
