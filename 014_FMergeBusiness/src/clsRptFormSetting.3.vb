@@ -274,6 +274,7 @@ Partial Public Class clsRptFormSetting
             End With 'For Table dt (BEGIN and END)
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
