@@ -193,7 +193,7 @@ Public Class clsRptAdvIntercoAsso
                 ' and @BookEntityIsReference True. Any suffix other than "No" counts as a
                 ' reference.
                 Dim arrSplit() As String = Split(Trim(cboEntity.Text("Fin_Entity_Main_Code")), "|")
-                If arrSplit.Length > 0 Then
+                If arrSplit.Length > 1 Then
                     sqlprmEntityCode.Value = arrSplit(0)
                     If arrSplit(1) = "No" Then
                         sqlprmBookIsReference.Value = False
@@ -213,7 +213,7 @@ Public Class clsRptAdvIntercoAsso
             'Deal Entity
             If Not sDealEntityCode = "0" Then
                 Dim arrSplit() As String = Split(Trim(sDealEntityCode), "|")
-                If arrSplit.Length > 0 Then
+                If arrSplit.Length > 1 Then
                     sqlprmDealEntityCode.Value = arrSplit(0)
                     If arrSplit(1) = "No" Then
                         sqlprmDealIsReference.Value = False

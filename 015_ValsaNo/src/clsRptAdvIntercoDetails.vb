@@ -165,7 +165,7 @@ Public Class clsRptAdvIntercoDetails
             ' a reference.
             If cboEntity.Text.Trim <> "" Then
                 BookEntityArr = Split(Trim(cboEntity.Text("Fin_Entity_Main_Code")), "|")
-                If BookEntityArr.Length > 0 Then
+                If BookEntityArr.Length > 1 Then
                     sSQLEntityCode.Value = BookEntityArr(0)
                     If BookEntityArr(1) = "No" Then
                         sBookEntityIsReference.Value = False
@@ -356,7 +356,7 @@ Public Class clsRptAdvIntercoDetails
 
             If cboEntity.Text.Trim <> "" Then
                 BookEntityArr = Split(Trim(cboEntity.Text("Fin_Entity_Main_Code")), "|")
-                If BookEntityArr.Length > 0 Then
+                If BookEntityArr.Length > 1 Then
                     sSQLEntityCode.Value = BookEntityArr(0)
                     If BookEntityArr(1) = "No" Then
                         sBookEntityIsReference.Value = False
