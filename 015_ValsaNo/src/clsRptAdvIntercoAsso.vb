@@ -278,6 +278,7 @@ Public Class clsRptAdvIntercoAsso
                 clsData.ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, dsReportInfo, strTitleEntity, strTempTable, strDocName, strNameDoc, ssHeader))
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 

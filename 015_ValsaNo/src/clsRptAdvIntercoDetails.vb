@@ -241,6 +241,7 @@ Public Class clsRptAdvIntercoDetails
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -431,6 +432,7 @@ Public Class clsRptAdvIntercoDetails
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
