@@ -265,6 +265,7 @@ Public Class clsRptBudgetBSYearRange
                 cboReportingPeriod.ReturnID(strResult, "Fin_Quater_Code")
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -334,6 +335,7 @@ Public Class clsRptBudgetBSYearRange
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 

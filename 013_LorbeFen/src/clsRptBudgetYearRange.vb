@@ -182,6 +182,7 @@ Public Class clsRptBudgetYearRange
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
@@ -275,6 +276,7 @@ Public Class clsRptBudgetYearRange
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function

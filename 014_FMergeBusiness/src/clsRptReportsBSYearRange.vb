@@ -237,6 +237,7 @@ Public Class clsRptReportsBSYearRange
                 cboReportingPeriod.ReturnID(currentPeriod, "Fin_Quater_Code")
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -306,6 +307,7 @@ Public Class clsRptReportsBSYearRange
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
