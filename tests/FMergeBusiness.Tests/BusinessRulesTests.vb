@@ -114,6 +114,18 @@ Public Class BusinessRulesTests
     End Sub
 
     <Fact>
+    Public Sub IntercoEntityTypedWithoutAChosenRowIsSentAsNoEntity()
+        ' The entity box holds text that matches no row, so its code is empty.
+        Dim args As Object() = {New DrateTix.FMerge_LookUp With {.Text = "Subsidiary A"}, New SqlClient.SqlParameter("@FinEntity", SqlDbType.Int), _
+                                New SqlClient.SqlParameter("@BookEntityIsReference", SqlDbType.Bit), "0", _
+                                New SqlClient.SqlParameter("@FinDealEntity", SqlDbType.Int), New SqlClient.SqlParameter("@DealEntityIsReference", SqlDbType.Bit)}
+        GetType(clsRptIntercoDetails).GetMethod("gf_ProcessReportCommon", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(New clsRptIntercoDetails, args)
+        Assert.Equal(0, args(1).Value)
+        Assert.Equal(False, args(2).Value)
+    End Sub
+
+    <Fact>
     Public Sub UnknownMessageKeyIsShownAsTheKey()
         Assert.Equal("[?:NoSuchMessage]", clsError.resourcesError.GetString("NoSuchMessage"))
     End Sub
