@@ -504,7 +504,7 @@ Public Class clsWIntercoJournal
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            sAllocateSegmentVariance = .Rows(0)("AllocateSegmentVariance")
+                            sAllocateSegmentVariance = IsDBStrNull(.Rows(0)("AllocateSegmentVariance"))
                         End If
                     End With
                 End If
@@ -528,7 +528,7 @@ Public Class clsWIntercoJournal
 
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     Public Sub pf_RetrieveDefaultBusinessSegment(ByRef sFinEntityCode As String, ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, ByRef sAllocateSegmentVariance As String)
@@ -735,6 +735,7 @@ Public Class clsWIntercoJournal
 
         Catch ex As Exception
             gf_ProcessReport = Nothing
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -757,8 +758,9 @@ Public Class clsWIntercoJournal
             If rdbtnEntity.Checked = True Then
                 dsResult = gf_ProcessReport(cboPeriod, cbotype, cboEntity)
             Else
-                dsResult = gf_ProcessReport(cboPeriod, cbotype, cboEntityA, IsDBNumberNull(cboEntityB.Text("Fin_Entity_Main_Code")))
+                dsResult = gf_ProcessReport(cboPeriod, cbotype, cboEntityA, IsDBStrNull(cboEntityB.Text("Fin_Entity_Main_Code")))
             End If
+            If dsResult Is Nothing Then Exit Function
 
             dgResult.Rows.Clear()
             With dsResult
@@ -774,9 +776,9 @@ Public Class clsWIntercoJournal
                                 lDgRow.Cells(1).Tag = .Rows(iLineCntr)("Fin_COA_Code")
                                 If IsDBNumberNull(.Rows(iLineCntr)("BookEntityValue")) > 0 Then
                                     lDgRow.Cells(2).Value = FormatNumber(0, True)
-                                    lDgRow.Cells(3).Value = FormatNumber(IsDBNumberNull(.Rows(iLineCntr)("BookEntityValue") * vPercentage), False)
+                                    lDgRow.Cells(3).Value = FormatNumber(IsDBNumberNull(.Rows(iLineCntr)("BookEntityValue")) * vPercentage, False)
                                 Else
-                                    lDgRow.Cells(2).Value = FormatNumber(IsDBNumberNull(.Rows(iLineCntr)("BookEntityValue") * vPercentage) * -1, False)
+                                    lDgRow.Cells(2).Value = FormatNumber(IsDBNumberNull(.Rows(iLineCntr)("BookEntityValue")) * vPercentage * -1, False)
                                     lDgRow.Cells(3).Value = FormatNumber(0, True)
                                 End If
                                 lDgRow.Cells("IndustriesCode").Value = .Rows(iLineCntr)("IndustriesDesc")
