@@ -393,10 +393,12 @@ Public Class clsTrxEntity
 
             'SET THE FORMAT OF NO OF SHARE PURCHASED
             cellStyle = New DataGridViewTextBoxCell()
-            ' The share count column gets a new cell template carrying the decimal format. The
-            ' cost columns use the integer format instead.
+            ' The share count column gets a new cell template and a default style carrying the
+            ' decimal format, so the rows already bound take it too. The cost columns use the
+            ' integer format instead.
             cellStyle.Style.Format = FinmergeDecimalFormat
             dgvSummary.dgvData.Columns("NoOfSharePurchased").CellTemplate = cellStyle
+            dgvSummary.dgvData.Columns("NoOfSharePurchased").DefaultCellStyle.Format = FinmergeDecimalFormat
 
             ' The entity lookup lists every entity of the current group and returns the
             ' description.
