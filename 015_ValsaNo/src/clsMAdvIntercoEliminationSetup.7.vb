@@ -329,10 +329,9 @@ Partial Public Class clsMAdvIntercoEliminationSetup
                             sEntityCode2 = .Rows(iLoopIndex)("EntityCode")
                             sEntityDesc2 = .Rows(iLoopIndex)("EntityDesc")
                             sEntityReference2 = .Rows(iLoopIndex)("EntityReference")
-                            ' Self pairs are skipped. Two selected rows with the same code but
-                            ' different references are also skipped, because only the code is
-                            ' compared.
-                            If sEntityCode1 <> sEntityCode2 Then
+                            ' Self pairs are skipped. Code and reference are compared together,
+                            ' so an entity and a reference entity with the same code are paired.
+                            If sEntityCode1 <> sEntityCode2 OrElse sEntityReference1 <> sEntityReference2 Then
                                 Dim drGenerate As DataRow
                                 drGenerate = dtCOAExcludeCloneGenerated.NewRow
                                 drGenerate("EntityCode") = sEntityCode1
@@ -434,14 +433,14 @@ Partial Public Class clsMAdvIntercoEliminationSetup
                                 ' generated set. The existing row keeps its account code and
                                 ' description.
                                 Dim DeleteRowClone() As DataRow = .Select("EntityCode = " & sEntityCode1 & " AND " & "EntityCodeII = " & sEntityCode2 & " AND " & "EntityReference=" & "'" & sEntityReference1 & "'" & " AND " & "EntityReferenceII = " & "'" & sEntityReference2 & "'")
-                                DeleteRowClone(i).Delete()
+                                If i < DeleteRowClone.Length Then DeleteRowClone(i).Delete()
                             Next
                         End If
                         Dim DeleteRow_Reverse() As DataRow = dtCOAExcludeTemp.Select("EntityCodeII = " & sEntityCode1 & " AND " & "EntityCode = " & sEntityCode2 & " AND " & "EntityReferenceII = " & "'" & sEntityReference1 & "'" & " AND " & "EntityReference = " & "'" & sEntityReference2 & "'")
                         If DeleteRow_Reverse.Length > 0 Then
                             For i As Integer = DeleteRow_Reverse.Length - 1 To 0 Step -1
-                                Dim DeleteRowClone_Reverse() As DataRow = .Select("EntityCode = " & sEntityCode2 & " AND " & "EntityCodeII = " & sEntityCode1 & " AND " & "EntityReference = " & "'" & sEntityReference2 & "'" & " AND " & "EntityReferenceII = " & "'" & sEntityReference1 & "'")
-                                DeleteRowClone_Reverse(i).Delete()
+                                Dim DeleteRowClone_Reverse() As DataRow = .Select("EntityCode = " & sEntityCode1 & " AND " & "EntityCodeII = " & sEntityCode2 & " AND " & "EntityReference = " & "'" & sEntityReference1 & "'" & " AND " & "EntityReferenceII = " & "'" & sEntityReference2 & "'")
+                                If i < DeleteRowClone_Reverse.Length Then DeleteRowClone_Reverse(i).Delete()
                             Next
                         End If
                     Next

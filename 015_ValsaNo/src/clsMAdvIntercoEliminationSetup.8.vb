@@ -36,8 +36,8 @@ Partial Public Class clsMAdvIntercoEliminationSetup
                         ' Each entity tag holds "code|reference", so "E01|R1" gives the entity
                         ' code "E01" at index 0 and the reference "R1" at index 1.
                         strEntityII = Split(Trim(IsDBStrNull(.Rows(i).Cells("EntityII").Tag)), "|")
-                        If strEntityI.Length > 0 Then
-                            If strEntityII.Length > 0 Then
+                        If strEntityI.Length > 1 Then
+                            If strEntityII.Length > 1 Then
                                 ' The match needs all four columns, so the row's entity must be
                                 ' the main entity and the other entity the deal entity.
                                 drAry1 = DsCoa.Tables(0).Select("Fin_Interco_EntityCode = '" & strEntityI(0) & "' " & _
@@ -53,8 +53,8 @@ Partial Public Class clsMAdvIntercoEliminationSetup
                         ' intercompany pair are caught.
                         strEntityI = Split(Trim(IsDBStrNull(.Rows(i).Cells("EntityII").Tag)), "|")
                         strEntityII = Split(Trim(IsDBStrNull(.Rows(i).Cells("EntityI").Tag)), "|")
-                        If strEntityI.Length > 0 Then
-                            If strEntityII.Length > 0 Then
+                        If strEntityI.Length > 1 Then
+                            If strEntityII.Length > 1 Then
                                 drAry2 = DsCoa.Tables(0).Select("Fin_Interco_EntityCode = '" & strEntityI(0) & "' " & _
                                                             "AND EntityReference = '" & strEntityI(1) & "' " & _
                                                             "AND Fin_Interco_EntityDealCode = '" & strEntityII(0) & "' " & _
@@ -68,8 +68,8 @@ Partial Public Class clsMAdvIntercoEliminationSetup
                         ' only rows for that one account reach the detail routine.
                         strEntityI = Split(Trim(IsDBStrNull(.Rows(i).Cells("EntityI").Tag)), "|")
                         strEntityII = Split(Trim(IsDBStrNull(.Rows(i).Cells("EntityII").Tag)), "|")
-                        If strEntityI.Length > 0 Then
-                            If strEntityII.Length > 0 Then
+                        If strEntityI.Length > 1 Then
+                            If strEntityII.Length > 1 Then
                                 drAryEntity = DsCoa.Tables(0).Select("Fin_Interco_EntityCode = '" & strEntityI(0) & "' " & _
                                                             "AND EntityReference = '" & strEntityI(1) & "' " & _
                                                             "AND Fin_Interco_EntityDealCode = '" & strEntityII(0) & "' " & _
@@ -82,8 +82,8 @@ Partial Public Class clsMAdvIntercoEliminationSetup
                         ' This is the reverse direction of the pair for the same single COA code.
                         strEntityI = Split(Trim(IsDBStrNull(.Rows(i).Cells("EntityII").Tag)), "|")
                         strEntityII = Split(Trim(IsDBStrNull(.Rows(i).Cells("EntityI").Tag)), "|")
-                        If strEntityI.Length > 0 Then
-                            If strEntityII.Length > 0 Then
+                        If strEntityI.Length > 1 Then
+                            If strEntityII.Length > 1 Then
                                 drAryDeal = DsCoa.Tables(0).Select("Fin_Interco_EntityCode = '" & strEntityI(0) & "' " & _
                                                             "AND EntityReference = '" & strEntityI(1) & "' " & _
                                                             "AND Fin_Interco_EntityDealCode = '" & strEntityII(0) & "' " & _

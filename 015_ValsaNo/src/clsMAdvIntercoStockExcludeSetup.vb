@@ -813,9 +813,9 @@ Public Class clsMAdvIntercoStockExcludeSetup
                             strEntDescII = .Rows(iRowSel)("EntityDesc")
                             strEntRefII = .Rows(iRowSel)("EntityReference")
 
-                            ' Only the codes are compared. Two selected rows with the same code
-                            ' are never paired, whatever their reference flags.
-                            If Not strEntCode = strEntCodeII Then
+                            ' Codes and reference flags are compared together, so two selected rows
+                            ' with the same code but different flags are paired.
+                            If Not (strEntCode = strEntCodeII And strEntRef = strEntRefII) Then
                                 drPair = dtPair.NewRow()
                                 drPair("EntityCode") = strEntCode
                                 drPair("EntityCodeII") = strEntCodeII

@@ -876,10 +876,9 @@ Public Class clsMIntercoOffSetExcludeSetup
                             strEntityDesc2 = .Rows(j)("EntityDesc")
                             strReference2 = .Rows(j)("EntityReference")
 
-                            ' A pair is skipped only when the codes match; the reference flag is
-                            ' not compared. A company and a reference entity with the same code
-                            ' are therefore never paired.
-                            If Not strEntityCode = strEntityCode2 Then
+                            ' A pair is skipped only when code and reference flag both match, so a
+                            ' company and a reference entity with the same code are paired.
+                            If Not (strEntityCode = strEntityCode2 And strReference1 = strReference2) Then
                                 drEntityOut = dtEntityExcludeOut.NewRow
                                 drEntityOut("EntityCode") = strEntityCode
                                 drEntityOut("EntityCodeII") = strEntityCode2
