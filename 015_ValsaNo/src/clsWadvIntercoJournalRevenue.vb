@@ -246,7 +246,7 @@ Public Class clsWadvIntercoJournalRevenue
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            sAllocateSegmentVariance = .Rows(0).Item("AllocateSegmentVariance")
+                            sAllocateSegmentVariance = FMergeBusiness.clsExtended.IsDBStrNull(.Rows(0).Item("AllocateSegmentVariance"))
                         End If
                     End With
                 End If
@@ -271,7 +271,7 @@ Public Class clsWadvIntercoJournalRevenue
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     Private Function gf_ProcessReport(ByRef cboPeriod As DrateTix.FMerge_LookUp, _
