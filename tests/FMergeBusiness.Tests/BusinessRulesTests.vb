@@ -126,6 +126,17 @@ Public Class BusinessRulesTests
     End Sub
 
     <Fact>
+    Public Sub ShareFormulaNumbersInsideALaterNameAreNotCheckedAsLiterals()
+        Assert.True(New clsMShareOfPercentageFormula().gf_ValidateFormulaNew(New ErrorProvider, "[Group]*[Share 2020]", New RichTextBox))
+        Assert.False(New clsMShareOfPercentageFormula().gf_ValidateFormulaNew(New ErrorProvider, "[Group]*150", New RichTextBox))
+    End Sub
+
+    <Fact>
+    Public Sub TransactionHeaderIsNotDeletableWhenItsUsageCheckCannotRun()
+        Assert.False(New clsTransactionHeader().gf_Validate(New ErrorProvider, "7"))
+    End Sub
+
+    <Fact>
     Public Sub UnknownMessageKeyIsShownAsTheKey()
         Assert.Equal("[?:NoSuchMessage]", clsError.resourcesError.GetString("NoSuchMessage"))
     End Sub
