@@ -134,7 +134,7 @@ Partial Public Class clsWDisposalGainLoss
 
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
