@@ -310,6 +310,7 @@ Public Class clsWAcquisitionGoodwill
                 Dim drAcqRow As DataGridViewRow
 
                 drAcqRow = dgResult.Rows(dgResult.RowCount - 1)
+                iCountGoodwill = dgResult.RowCount - 1
 
                 With drAcqRow
 
@@ -450,6 +451,7 @@ Public Class clsWAcquisitionGoodwill
                 Dim drAcqRow As DataGridViewRow
 
                 drAcqRow = dgResult.Rows(dgResult.RowCount - 1)
+                iCountGoodwill = dgResult.RowCount - 1
 
                 With drAcqRow
 
@@ -560,10 +562,8 @@ Public Class clsWAcquisitionGoodwill
             ' account.
             If (numDebit.Text - numCredit.Text) <> 0 Then
 
-                iCountGoodwill = 0
-
                 With dgResult
-                    For iCount = 0 To .Rows.Count - 1
+                    For iCount = iCountGoodwill To .Rows.Count - 1
                         If clsExtended.IsDBNumberNothing(.Rows(iCount).Cells("Fin_COA_Code").Tag) <> 0 Then
                             If .Rows(iCount).Cells("Fin_COA_Code").Tag = cboGoodwill.Text("Fin_COA_Code") Then
                                 iCountGoodwill = iCount
