@@ -109,6 +109,7 @@ Partial Public Class clsNewCompanyWizard
                         prmCOA_LevelTwo_Code.Value = .Rows(index).Item("COA_LevelTwo_Code")
                         prmDescription.Value = .Rows(index).Item("Description")
                         prmFinCOA_LevelOne_Code.Value = pf_getFinCOALevelOneCode(.Rows(index).Item("COA_LevelOne_Code").ToString, .Rows(index).Item("LevelOneDescription").ToString.Replace("'", "''"), sGroupCode)
+                        If prmFinCOA_LevelOne_Code.Value Is Nothing Then Return False
                         prmLoginID.Value = gLoginId
                         prmFinCOA_LevelTwo_CodeReturn.Direction = ParameterDirection.Output
 
@@ -173,6 +174,7 @@ Partial Public Class clsNewCompanyWizard
                         prmCOA_LevelThree_Code.Value = .Rows(index).Item("COA_LevelThree_Code")
                         prmDescription.Value = .Rows(index).Item("Description")
                         prmFinCOA_LevelTwo_Code.Value = pf_getFinCOALevelTwoCode(.Rows(index).Item("COA_LevelTwo_Code").ToString, .Rows(index).Item("LevelTwoDescription").ToString.Replace("'", "''"), sGroupCode)
+                        If prmFinCOA_LevelTwo_Code.Value Is Nothing Then Return False
                         prmLoginID.Value = gLoginId
                         prmFinCOA_LevelThree_CodeReturn.Direction = ParameterDirection.Output
 
@@ -249,6 +251,7 @@ Partial Public Class clsNewCompanyWizard
                             prmCOACode.Value = .Rows(index).Item("COA_Code")
                             prmDescription.Value = .Rows(index).Item("Description")
                             prmFinCOALevelThree.Value = pf_getFinCOALevelThreeCode(.Rows(index).Item("COA_LevelThree_Code"), .Rows(index).Item("COALevelThreeDesc").ToString.Replace("'", "''"), sGroupCode)
+                            If prmFinCOALevelThree.Value Is Nothing Then Return False
                             prmFinSubCategoryCode.Value = pf_getFinCashFlowSubCatCode(.Rows(index).Item("SubCategoryCode"), .Rows(index).Item("SubCategoryDesc").ToString.Replace("'", "''"), sGroupCode)
                             prmFinCashFlowCode.Value = ""
                             prmFinScheduleNineCode.Value = .Rows(index).Item("Schedule_Nine")
@@ -318,7 +321,7 @@ Partial Public Class clsNewCompanyWizard
             Return sCOALevelOneCode
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
-            Return "0"
+            Return Nothing
         End Try
     End Function
 
@@ -337,7 +340,7 @@ Partial Public Class clsNewCompanyWizard
             Return sCOALevelTwoCode
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
-            Return "0"
+            Return Nothing
         End Try
     End Function
 
@@ -356,7 +359,7 @@ Partial Public Class clsNewCompanyWizard
             Return sCOALevelThreeCode
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
-            Return "0"
+            Return Nothing
         End Try
     End Function
 

@@ -588,6 +588,7 @@ Public Class clsProfitLoss
 
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -679,6 +680,7 @@ Public Class clsProfitLoss
 
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -809,6 +811,7 @@ Public Class clsProfitLoss
 
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -903,6 +906,7 @@ Public Class clsProfitLoss
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, ds, sReportTitle, strDSname, strRptFileName, sGroupName, sYear))
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1002,6 +1006,7 @@ Public Class clsProfitLoss
             End If
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1099,6 +1104,7 @@ Public Class clsProfitLoss
             End If
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1196,6 +1202,7 @@ Public Class clsProfitLoss
                 gclsReport.gf_ExecuteReport(True, rptViewer, ds, sReportTitle, strDSname, strRptFileName, sGroupName, pgTransactionYearType & " " & cboFromPeriod.Text)
             End If
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1318,6 +1325,7 @@ Public Class clsProfitLoss
                 gclsReport.gf_ExecuteReport(True, rptViewer, ds, sReportTitle, strDSname, strRptFileName, sGroupName, pgTransactionYearType & " " & cboFromPeriod.Text)
             End If
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1433,6 +1441,7 @@ Public Class clsProfitLoss
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, ds, sReportTitle, strDSname, strRptFileName, sGroupName, pgTransactionYearType & " " & cboFromPeriod.Text))
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1573,6 +1582,7 @@ Public Class clsProfitLoss
 
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1679,6 +1689,7 @@ Public Class clsProfitLoss
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, ds, sReportTitle, strDSname, strRptFileName, sGroupName, sYear))
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1792,6 +1803,7 @@ Public Class clsProfitLoss
             End If
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -1899,6 +1911,7 @@ Public Class clsProfitLoss
             End If
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -2020,6 +2033,7 @@ Public Class clsProfitLoss
 
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -2201,7 +2215,12 @@ Public Class clsProfitLoss
                     ' ApplicationClass starts a separate Excel instance. It is kept hidden while
                     ' the sheets are changed.
                     objExcel = New Microsoft.Office.Interop.Excel.ApplicationClass
-                    objWorkBook = objExcel.Workbooks.Open(sLocation & "\" & sFileName & ".xls")
+                    Try
+                        objWorkBook = objExcel.Workbooks.Open(sLocation & "\" & sFileName & ".xls")
+                    Catch
+                        clsExtended.gf_KillExcelProcess(objExcel, objWorkBook)
+                        Throw
+                    End Try
                     objExcel.Visible = False
 
                     Try
@@ -2449,6 +2468,7 @@ Public Class clsProfitLoss
             End If
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -2533,7 +2553,12 @@ Public Class clsProfitLoss
                     End If
 
                     objExcel = New Microsoft.Office.Interop.Excel.ApplicationClass
-                    objWorkBook = objExcel.Workbooks.Open(sLocation & "\" & sFileName & ".xls")
+                    Try
+                        objWorkBook = objExcel.Workbooks.Open(sLocation & "\" & sFileName & ".xls")
+                    Catch
+                        clsExtended.gf_KillExcelProcess(objExcel, objWorkBook)
+                        Throw
+                    End Try
                     objExcel.Visible = False
 
                     Try
@@ -2572,6 +2597,7 @@ Public Class clsProfitLoss
                 End If
             End If
 
+            gf_LoadSegmentErrorReport = True
         Catch ex As Exception
             If ex.GetType.ToString = "System.IO.IOException" Then
                 Dim sError As String
@@ -2753,6 +2779,7 @@ Public Class clsProfitLoss
 
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -2834,6 +2861,7 @@ Public Class clsProfitLoss
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, ds, sReportTitle, strDSname, strRptFileName, sGroupName, sYear))
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 

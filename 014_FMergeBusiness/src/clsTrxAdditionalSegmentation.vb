@@ -54,7 +54,7 @@ Public Class clsTrxAdditionalSegmentation
                 .Columns.Insert(0, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns.Item(0).HeaderText = "Item Code"
                 .Columns.Item(0).Tag = "Fin_SegmentInfoTranDescCode" 'COnditional Key
-                .Columns.Item(0).Width = Len(.Columns.Item(0).HeaderText)
+                .Columns.Item(0).Width = Len(.Columns.Item(0).HeaderText) * 10
 
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns.Item(1).HeaderText = "Description"
@@ -319,7 +319,7 @@ Public Class clsTrxAdditionalSegmentation
                     With .Rows(irow)
 
                         'Business Segment
-                        If Not clsExtended.IsDBNumberNothing(.Cells(0).Tag) = 0 Then
+                        If Not clsExtended.IsDBNumberNothing(.Cells(0).Tag) = 0 AndAlso .Cells.Count > 7 Then
                             If gf_CheckDSUncUna(dsSegInfo, .Cells(0).Tag, 5, True) Then
                                 'Business Segment UnClified & Allocated
                                 If Not clsExtended.IsDBNumberNothing(.Cells(5).Tag) > 0 Then
@@ -759,6 +759,7 @@ Public Class clsTrxAdditionalSegmentation
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             pf_SaveDetail = False
             Exit Function
         End Try
@@ -1213,7 +1214,7 @@ Public Class clsTrxAdditionalSegmentation
                        "WHERE M_SegmentInfo_TranDesc.GroupCode = '" & gCompanyCode & "' AND " & _
                        "      Fin_SegmentInfoTranDescCode = '" & sFinTransCode & "' AND " & _
                        "      M_SegmentInfo_TranDesc.Fin_AccountTypeCode IS NOT NULL AND " & _
-                       "      AccountTypeCode IN ('31', '32', '38.2', '62', '63', '71') AND "
+                       "      AccountTypeCode IN ('31', '32', '38.2', '62', '63', '71', '29', '30') AND "
 
                 Select Case intClickColumn
                     Case 5
@@ -1660,6 +1661,7 @@ Public Class clsTrxAdditionalSegmentation
 
             dgDetails.Rows(iRowIndex).Cells(3).Value = clsExtended.IsDBNumberNull(clsForexRate.Text).ToString("N13")
             dgDetails.Rows(iRowIndex).Cells(3).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(dgDetails.Rows(iRowIndex).Cells(3).Value)
+            Return True
 
 
         Catch ex As Exception
@@ -1724,10 +1726,10 @@ Public Class clsTrxAdditionalSegmentation
                                "     M_Entity_Details_Industries.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "WHERE M_Industries.GroupCode = '" & gCompanyCode & "' AND " & _
                                "      M_Entity_Main.Fin_Entity_Main_Code ='" & cboEntity.Text("FIn_Entity_Main_Code") & "' " & _
-                               "UNION ALL " & _
+                               "UNION " & _
                                "SELECT Fin_IndustriesCode, Description FROM M_Industries WITH (NOLOCK) WHERE Fin_IndustriesCode = (SELECT AdjustmentIndustry FROM M_GroupProfile_Extra WITH (NOLOCK) " & _
                                "                            WHERE GroupCode = '" & gCompanyCode & "') " & _
-                               "UNION ALL SELECT Fin_IndustriesCode, Description FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Industries WITH (NOLOCK) ON " & _
+                               "UNION SELECT Fin_IndustriesCode, Description FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Industries WITH (NOLOCK) ON " & _
                                "     M_GroupProfile_Extra.UnallocatedIndustry = M_Industries.Fin_IndustriesCode " & _
                                "WHERE M_GroupProfile_Extra.GroupCode = '" & gCompanyCode & "' " & _
                                "ORDER BY Description"
@@ -1777,10 +1779,10 @@ Public Class clsTrxAdditionalSegmentation
                                "     M_Entity_Details_Country_Location.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "WHERE M_Entity_Main.Group_Code='" & gCompanyCode & "' AND " & _
                                "      M_Entity_Main.Fin_Entity_Main_Code ='" & cboEntity.Text("FIn_Entity_Main_Code") & "' " & _
-                               "UNION ALL " & _
+                               "UNION " & _
                                "SELECT Fin_CountryCode, Description FROM M_Country WITH (NOLOCK) WHERE Fin_CountryCode = (SELECT AdjustmentCountry FROM M_GroupProfile_Extra WITH (NOLOCK) " & _
                                "                         WHERE GroupCode = '" & gCompanyCode & "') " & _
-                               "UNION ALL SELECT Fin_CountryCode, Description FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Country WITH (NOLOCK) ON " & _
+                               "UNION SELECT Fin_CountryCode, Description FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Country WITH (NOLOCK) ON " & _
                                "     M_GroupProfile_Extra.UnallocatedCountry = M_Country.Fin_CountryCode " & _
                                "WHERE M_GroupProfile_Extra.GroupCode = '" & gCompanyCode & "' " & _
                                "ORDER BY Description"
@@ -1830,10 +1832,10 @@ Public Class clsTrxAdditionalSegmentation
                                "     M_Entity_Details_Country_Assets.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code " & _
                                "WHERE M_Entity_Main.Group_Code='" & gCompanyCode & "' AND " & _
                                "      M_Entity_Main.Fin_Entity_Main_Code ='" & cboEntity.Text("FIn_Entity_Main_Code") & "' " & _
-                               "UNION ALL " & _
+                               "UNION " & _
                                "SELECT Fin_CountryCode, Description FROM M_Country WITH (NOLOCK) WHERE Fin_CountryCode = (SELECT AdjustmentCountry FROM M_GroupProfile_Extra WITH (NOLOCK) " & _
                                "                         WHERE GroupCode = '" & gCompanyCode & "') " & _
-                               "UNION ALL SELECT Fin_CountryCode, Description FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Country WITH (NOLOCK) ON " & _
+                               "UNION SELECT Fin_CountryCode, Description FROM M_GroupProfile_Extra WITH (NOLOCK) INNER JOIN M_Country WITH (NOLOCK) ON " & _
                                "     M_GroupProfile_Extra.UnallocatedCountry = M_Country.Fin_CountryCode " & _
                                "WHERE M_GroupProfile_Extra.GroupCode = '" & gCompanyCode & "' " & _
                                "ORDER BY Description"

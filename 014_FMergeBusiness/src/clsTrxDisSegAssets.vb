@@ -163,8 +163,9 @@ Public Class clsTrxDisSegAssets
             End With
             ' The balances are re-formatted after the arithmetic, which leaves plain numbers in
             ' the boxes.
-            txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text), False)
-            txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text), False)
+            txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text))
+            txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text))
+            RetrieveCountry = dSet
         Catch ex As Exception
             RetrieveCountry = Nothing
             gclsError.gf_ErrorHandler(ex, True)
@@ -196,8 +197,8 @@ Public Class clsTrxDisSegAssets
                     With .Tables(0)
                         If .Rows.Count > 0 Then
 
-                            dgvDetails.Rows(iRowIndex).Cells("Debit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportDebit")), False)
-                            dgvDetails.Rows(iRowIndex).Cells("Credit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportCredit")), False)
+                            dgvDetails.Rows(iRowIndex).Cells("Debit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportDebit")))
+                            dgvDetails.Rows(iRowIndex).Cells("Credit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportCredit")))
                         Else
                             dgvDetails.Rows(iRowIndex).Cells("Debit").Value = 0
                             dgvDetails.Rows(iRowIndex).Cells("Credit").Value = 0
@@ -216,6 +217,7 @@ Public Class clsTrxDisSegAssets
     Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sImportRate As String) As Boolean
         Try
             Call SaveImportRecord(sImportCode, dgvDetails, sImportRate)
+            gf_SaveRecord = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try

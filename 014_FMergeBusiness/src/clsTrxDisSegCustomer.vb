@@ -167,8 +167,9 @@ Public Class clsTrxDisSegCustomer
 
                 End If
             End With
-            txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text), False)
-            txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text), False)
+            txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text))
+            txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text))
+            RetrieveCountry = dsData
         Catch ex As Exception
             RetrieveCountry = Nothing
             gclsError.gf_ErrorHandler(ex, True)
@@ -197,8 +198,8 @@ Public Class clsTrxDisSegCustomer
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            dgvDetails.Rows(iRowIndex).Cells("Debit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportDebit")), False)
-                            dgvDetails.Rows(iRowIndex).Cells("Credit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportCredit")), False)
+                            dgvDetails.Rows(iRowIndex).Cells("Debit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportDebit")))
+                            dgvDetails.Rows(iRowIndex).Cells("Credit").Value = FormatNumber(IsDBNumberNull(.Rows(0).Item("ImportCredit")))
                         Else
                             dgvDetails.Rows(iRowIndex).Cells("Debit").Value = 0
                             dgvDetails.Rows(iRowIndex).Cells("Credit").Value = 0
@@ -218,6 +219,7 @@ Public Class clsTrxDisSegCustomer
     Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef sImportRate As String) As Boolean
         Try
             SaveImportRecord(sImportCode, dgvDetails, sImportRate)
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)

@@ -116,7 +116,7 @@ Public Class clsTrxDisSegIndustries
             ' again on save.
             dgvDetails.Columns("Fin_IndustriesCode").Visible = False
             dgvDetails.Columns("Description").ReadOnly = True
-            dgvDetails.Columns("Description").HeaderText = "Country"
+            dgvDetails.Columns("Description").HeaderText = "Industry"
             ' The lock is decided from the balance passed in, before the saved allocations are
             ' subtracted. A side whose balance is already zero cannot be edited.
             If CDbl(txtDbBalance.Text) = 0 Then
@@ -146,8 +146,9 @@ Public Class clsTrxDisSegIndustries
             End With
             ' The subtraction writes unformatted Double text, so both boxes are formatted again
             ' here.
-            txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text), False)
-            txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text), False)
+            txtDbBalance.Text = FormatNumber(IsDBNumberNull(txtDbBalance.Text))
+            txtCrBalance.Text = FormatNumber(IsDBNumberNull(txtCrBalance.Text))
+            RetrieveCountry = dSource
         Catch Ex As Exception
             RetrieveCountry = Nothing
             gclsError.gf_ErrorHandler(Ex, True)
@@ -180,8 +181,8 @@ Public Class clsTrxDisSegIndustries
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
-                            dgvDetails.Rows(iRowIndex).Cells("Debit").Value = FormatNumber(IsDBNumberNull(.Rows(0)("ImportDebit")), False)
-                            dgvDetails.Rows(iRowIndex).Cells("Credit").Value = FormatNumber(IsDBNumberNull(.Rows(0)("ImportCredit")), False)
+                            dgvDetails.Rows(iRowIndex).Cells("Debit").Value = FormatNumber(IsDBNumberNull(.Rows(0)("ImportDebit")))
+                            dgvDetails.Rows(iRowIndex).Cells("Credit").Value = FormatNumber(IsDBNumberNull(.Rows(0)("ImportCredit")))
                         Else
                             dgvDetails.Rows(iRowIndex).Cells("Debit").Value = 0
                             dgvDetails.Rows(iRowIndex).Cells("Credit").Value = 0
@@ -200,6 +201,7 @@ Public Class clsTrxDisSegIndustries
     Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef sImportRate As String) As Boolean
         Try
             SaveImportRecord(sImportCode, dgvDetails, sImportRate)
+            gf_SaveRecord = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
