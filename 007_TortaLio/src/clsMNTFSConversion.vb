@@ -331,31 +331,26 @@ Public Class clsMNTFSConversion
     ''' <remarks></remarks>
     ''' -----------------------------------------------------------------------------
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
-        Try
-            Dim sSql As String
-            Dim dsData As DataSet
+        Dim sSql As String
+        Dim dsData As DataSet
 
-            gf_RetrieveExistingCode = ""
-            dsData = New DataSet
+        gf_RetrieveExistingCode = ""
+        dsData = New DataSet
 
-            sSql = "SELECT Code FROM M_Notes_Conversion " &
-                    "WITH (NOLOCK) WHERE GroupCode = '" & clsData.GroupId & "' AND " &
-                    "Fin_Notes_Conversion_Code = '" & sFinCode.Replace("'", "''") & "'"
-            dsData = clsConnection.gf_ExecuteDataset(sSql)
+        sSql = "SELECT Code FROM M_Notes_Conversion " &
+                "WITH (NOLOCK) WHERE GroupCode = '" & clsData.GroupId & "' AND " &
+                "Fin_Notes_Conversion_Code = '" & sFinCode.Replace("'", "''") & "'"
+        dsData = clsConnection.gf_ExecuteDataset(sSql)
 
-            With dsData
-                If .Tables.Count > 0 Then
-                    With .Tables(0)
-                        If .Rows.Count > 0 Then
-                            gf_RetrieveExistingCode = CStr(.Rows(0)("Code"))
-                        End If
-                    End With
-                End If
-            End With
-
-        Catch ex As Exception
-            Throw
-        End Try
+        With dsData
+            If .Tables.Count > 0 Then
+                With .Tables(0)
+                    If .Rows.Count > 0 Then
+                        gf_RetrieveExistingCode = CStr(.Rows(0)("Code"))
+                    End If
+                End With
+            End If
+        End With
     End Function
 
     ''' -----------------------------------------------------------------------------

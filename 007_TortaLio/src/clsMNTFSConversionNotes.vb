@@ -424,28 +424,24 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
         Dim dsNotesConvesionNotes As DataSet
         Dim sSql As String
 
-        Try
-            ' Returns "" when no row matches. A failed query is passed on to the caller.
-            gf_RetrieveExistingCode = ""
+        ' Returns "" when no row matches. A failed query is passed on to the caller.
+        gf_RetrieveExistingCode = ""
 
-            dsNotesConvesionNotes = New DataSet
+        dsNotesConvesionNotes = New DataSet
 
 
-            sSql = "SELECT Code FROM M_Notes_ConvesionNotes WITH (NOLOCK) WHERE GroupCode = @GroupCode AND Fin_Notes_ConversionNotes_Code = @Fin_Notes_ConversionNotes_Code"
-            dsNotesConvesionNotes = lf_ExecuteDataset(sSql, lf_Param("@GroupCode", clsData.GroupId), lf_Param("@Fin_Notes_ConversionNotes_Code", sFinCode))
+        sSql = "SELECT Code FROM M_Notes_ConvesionNotes WITH (NOLOCK) WHERE GroupCode = @GroupCode AND Fin_Notes_ConversionNotes_Code = @Fin_Notes_ConversionNotes_Code"
+        dsNotesConvesionNotes = lf_ExecuteDataset(sSql, lf_Param("@GroupCode", clsData.GroupId), lf_Param("@Fin_Notes_ConversionNotes_Code", sFinCode))
 
-            With dsNotesConvesionNotes
-                If .Tables.Count > 0 Then
-                    With .Tables(0)
-                        If .Rows.Count > 0 Then
-                            gf_RetrieveExistingCode = .Rows(0)("Code")
-                        End If
-                    End With
-                End If
-            End With
-        Catch ex As Exception
-            Throw
-        End Try
+        With dsNotesConvesionNotes
+            If .Tables.Count > 0 Then
+                With .Tables(0)
+                    If .Rows.Count > 0 Then
+                        gf_RetrieveExistingCode = .Rows(0)("Code")
+                    End If
+                End With
+            End If
+        End With
 
     End Function
 

@@ -1133,25 +1133,21 @@ Public Class clsMNTFSJournal
     Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String) As String
         Dim dsData As DataSet
         Dim strSQLQuerry As String
-        Try
-            gf_RetrieveRecord = ""
+        gf_RetrieveRecord = ""
 
-            dsData = New DataSet
-            strSQLQuerry = "SELECT NTFS_M_JournalCode FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) WHERE GroupCode = '" & clsData.GroupId & "' AND " & _
-                            "Fin_Notes_MJournalCode = '" & Replace(sFinCode, "'", "''") & "'"
-            dsData = clsConnection.gf_ExecuteDataset(strSQLQuerry)
-            With dsData
-                If .Tables.Count > 0 Then
-                    With .Tables(0)
-                        If .Rows.Count > 0 Then
-                            gf_RetrieveRecord = Trim(.Rows(0).Item("NTFS_M_JournalCode"))
-                        End If
-                    End With
-                End If
-            End With
-        Catch ex As Exception
-            Throw
-        End Try
+        dsData = New DataSet
+        strSQLQuerry = "SELECT NTFS_M_JournalCode FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) WHERE GroupCode = '" & clsData.GroupId & "' AND " & _
+                        "Fin_Notes_MJournalCode = '" & Replace(sFinCode, "'", "''") & "'"
+        dsData = clsConnection.gf_ExecuteDataset(strSQLQuerry)
+        With dsData
+            If .Tables.Count > 0 Then
+                With .Tables(0)
+                    If .Rows.Count > 0 Then
+                        gf_RetrieveRecord = Trim(.Rows(0).Item("NTFS_M_JournalCode"))
+                    End If
+                End With
+            End If
+        End With
     End Function
 
     ''' <summary>

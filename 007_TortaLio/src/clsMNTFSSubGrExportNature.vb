@@ -672,25 +672,20 @@ Public Class clsMNTFSSubGrExportNature
         Dim dsData As DataSet
         Dim sSQL As String
 
-        Try
-            gf_RetrieveRecord = ""
-            dsData = New DataSet
-            sSQL = "SELECT Code FROM M_NotesV2_SubGroupExport_Nature_Main WITH (NOLOCK) WHERE GroupCode = '" & clsData.GroupId & "'" & _
-                         " AND Fin_Notes_Export_Nature_Code = '" & Replace(sFinCode, "'", "''") & "'"
-            dsData = clsConnection.gf_ExecuteDataset(sSQL)
-            With dsData
-                If .Tables.Count > 0 Then
-                    With .Tables(0)
-                        If .Rows.Count > 0 Then
-                            gf_RetrieveRecord = Trim(.Rows(0)("Code"))
-                        End If
-                    End With
-                End If
-            End With
-
-        Catch ex As Exception
-            Throw
-        End Try
+        gf_RetrieveRecord = ""
+        dsData = New DataSet
+        sSQL = "SELECT Code FROM M_NotesV2_SubGroupExport_Nature_Main WITH (NOLOCK) WHERE GroupCode = '" & clsData.GroupId & "'" & _
+                     " AND Fin_Notes_Export_Nature_Code = '" & Replace(sFinCode, "'", "''") & "'"
+        dsData = clsConnection.gf_ExecuteDataset(sSQL)
+        With dsData
+            If .Tables.Count > 0 Then
+                With .Tables(0)
+                    If .Rows.Count > 0 Then
+                        gf_RetrieveRecord = Trim(.Rows(0)("Code"))
+                    End If
+                End With
+            End If
+        End With
 
     End Function
 

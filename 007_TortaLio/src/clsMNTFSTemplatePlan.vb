@@ -522,28 +522,22 @@ Public Class clsMNTFSTemplatePlan
     End Function
 
     Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String) As String
-        Try
-            gf_RetrieveRecord = ""
-            Dim dsData As New DataSet
-            Dim sSQL As String
-            sSQL = "SELECT Code FROM M_NotesV2_TemplatePlan_Main WITH (NOLOCK) WHERE GroupCode = '" & clsData.GroupId & "' AND " & _
-                   "Fin_Notes_TemplatePlan_Code = '" & Replace(sFinCode, "'", "''") & "'"
+        gf_RetrieveRecord = ""
+        Dim dsData As New DataSet
+        Dim sSQL As String
+        sSQL = "SELECT Code FROM M_NotesV2_TemplatePlan_Main WITH (NOLOCK) WHERE GroupCode = '" & clsData.GroupId & "' AND " & _
+               "Fin_Notes_TemplatePlan_Code = '" & Replace(sFinCode, "'", "''") & "'"
 
-            dsData = DralaNorBusiness.clsConnection.gf_ExecuteDataset(sSQL)
-            With dsData
-                If .Tables.Count > 0 Then
-                    With .Tables(0)
-                        If .Rows.Count > 0 Then
-                            gf_RetrieveRecord = .Rows(0).Item("Code")
-                        End If
-                    End With
-                End If
-            End With
-
-
-        Catch oExcept As Exception
-            Throw
-        End Try
+        dsData = DralaNorBusiness.clsConnection.gf_ExecuteDataset(sSQL)
+        With dsData
+            If .Tables.Count > 0 Then
+                With .Tables(0)
+                    If .Rows.Count > 0 Then
+                        gf_RetrieveRecord = .Rows(0).Item("Code")
+                    End If
+                End With
+            End If
+        End With
     End Function
 
     Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, _

@@ -340,30 +340,25 @@ Public Class clsMNotesCategoryType
         Dim dtbResults As DataTable
         Dim sSQLstring As String
 
-        Try
-            gf_RetrieveExistingCode = ""
+        gf_RetrieveExistingCode = ""
 
-            dtsResults = New DataSet
-            sSQLstring = "SELECT Code FROM M_Notes_CategoryType WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "' AND Fin_Notes_CategoryType_Code = '" & Replace(sFinCode, "'", "''") & "'"
-            dtsResults = clsConnection.gf_ExecuteDataset(sSQLstring)
+        dtsResults = New DataSet
+        sSQLstring = "SELECT Code FROM M_Notes_CategoryType WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "' AND Fin_Notes_CategoryType_Code = '" & Replace(sFinCode, "'", "''") & "'"
+        dtsResults = clsConnection.gf_ExecuteDataset(sSQLstring)
 
-            With dtsResults
-                If .Tables.Count > 0 Then
-                    dtbResults = .Tables(0)
+        With dtsResults
+            If .Tables.Count > 0 Then
+                dtbResults = .Tables(0)
 
-                    If dtbResults.Rows.Count > 0 Then
-                        gf_RetrieveExistingCode = dtbResults.Rows(0)("Code")
-                    End If
-
-                    dtbResults = Nothing
+                If dtbResults.Rows.Count > 0 Then
+                    gf_RetrieveExistingCode = dtbResults.Rows(0)("Code")
                 End If
-            End With
 
-            dtsResults = Nothing
+                dtbResults = Nothing
+            End If
+        End With
 
-        Catch ex As Exception
-            Throw
-        End Try
+        dtsResults = Nothing
     End Function
 
     ''' <summary>

@@ -310,37 +310,33 @@ Public Class clsMNotesSection
     ''' Returns "" when no row matches. A failed query is passed on to the caller.
     ''' </summary>
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
-        Try
-            Dim sSQLStmt As String
-            Dim dsFinCode As DataSet
-            Dim dtFinCode As DataTable
+        Dim sSQLStmt As String
+        Dim dsFinCode As DataSet
+        Dim dtFinCode As DataTable
 
-            gf_RetrieveExistingCode = ""
+        gf_RetrieveExistingCode = ""
 
-            dsFinCode = New DataSet
+        dsFinCode = New DataSet
 
-            sSQLStmt = "SELECT Code FROM M_Notes_Section WITH (NOLOCK) " _
-                        & "WHERE GroupCode = '" & clsData.GroupId & "' AND " _
-                        & "Fin_Notes_Section_Code = '" & Replace(sFinCode, "'", "''") & "'"
+        sSQLStmt = "SELECT Code FROM M_Notes_Section WITH (NOLOCK) " _
+                    & "WHERE GroupCode = '" & clsData.GroupId & "' AND " _
+                    & "Fin_Notes_Section_Code = '" & Replace(sFinCode, "'", "''") & "'"
 
-            dsFinCode = gf_ExecuteDataset(sSQLStmt)
+        dsFinCode = gf_ExecuteDataset(sSQLStmt)
 
-            With dsFinCode
-                If .Tables.Count > 0 Then
-                    dtFinCode = .Tables(0)
+        With dsFinCode
+            If .Tables.Count > 0 Then
+                dtFinCode = .Tables(0)
 
-                    If dtFinCode.Rows.Count > 0 Then
-                        gf_RetrieveExistingCode = CType(dtFinCode.Rows(0)("Code"), String)
-                    End If
-
-                    dtFinCode = Nothing
+                If dtFinCode.Rows.Count > 0 Then
+                    gf_RetrieveExistingCode = CType(dtFinCode.Rows(0)("Code"), String)
                 End If
-            End With
 
-            dsFinCode = Nothing
-        Catch ex As Exception
-            Throw
-        End Try
+                dtFinCode = Nothing
+            End If
+        End With
+
+        dsFinCode = Nothing
     End Function
     Public Overloads Function gf_DeleteRecord(ByRef sFinNotesSectionCode As String, ByRef sFormName As String) As Boolean
         Try

@@ -441,27 +441,22 @@ Public Class clsMNotesSubCategory
         Dim dstRetrieve As New DataSet
         Dim dtTableControl As DataTable
 
-        Try
-            gf_RetrieveExistingCode = ""
+        gf_RetrieveExistingCode = ""
 
-            sqlCommand = "SELECT Code " & _
-                         "FROM M_Notes_SubCategory WITH (NOLOCK) " & _
-                         "WHERE GroupCode = '" & clsData.GroupId & "' AND Fin_Notes_SubCategory_Code = '" & Replace(sFinCode, "'", "''") & "'"
+        sqlCommand = "SELECT Code " & _
+                     "FROM M_Notes_SubCategory WITH (NOLOCK) " & _
+                     "WHERE GroupCode = '" & clsData.GroupId & "' AND Fin_Notes_SubCategory_Code = '" & Replace(sFinCode, "'", "''") & "'"
 
-            dstRetrieve = gf_ExecuteDataset(sqlCommand)
+        dstRetrieve = gf_ExecuteDataset(sqlCommand)
 
-            With dstRetrieve
-                If .Tables.Count > 0 Then
-                    dtTableControl = .Tables(0)
-                    If dtTableControl.Rows.Count > 0 Then gf_RetrieveExistingCode = CStr(dtTableControl.Rows(0).Item("Code"))
-                    dtTableControl = Nothing
-                End If
-            End With
-            dstRetrieve = Nothing
-
-        Catch ex As Exception
-            Throw
-        End Try
+        With dstRetrieve
+            If .Tables.Count > 0 Then
+                dtTableControl = .Tables(0)
+                If dtTableControl.Rows.Count > 0 Then gf_RetrieveExistingCode = CStr(dtTableControl.Rows(0).Item("Code"))
+                dtTableControl = Nothing
+            End If
+        End With
+        dstRetrieve = Nothing
     End Function
 
     Public Overloads Function gf_DeleteRecord(ByRef sFinSubCategoryCode As String, ByRef sFormName As String) As Boolean

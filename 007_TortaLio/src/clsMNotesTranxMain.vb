@@ -484,26 +484,21 @@ Public Class clsMNotesTranxMain
         Dim dtbData As DataTable
         Dim strSelect As String
 
-        Try
-
-            gf_RetrieveExistingCode = ""
-            dtsData = New DataSet
-            strSelect = "SELECT Code FROM M_Notes_MainTranx WITH (NOLOCK) " & _
-                        "WHERE GroupCode = '" & clsData.GroupId & "' AND " & _
-                        "Fin_Notes_MainTranx_Code = '" & Replace(sFinCode, "'", "''") & "'"
-            dtsData = clsConnection.gf_ExecuteDataset(strSelect)
-            With dtsData
-                If .Tables.Count > 0 Then
-                    dtbData = .Tables(0)
-                    If dtbData.Rows.Count > 0 Then
-                        ' Only the first matching row is used.
-                        gf_RetrieveExistingCode = dtbData.Rows(0).Item("Code")
-                    End If
+        gf_RetrieveExistingCode = ""
+        dtsData = New DataSet
+        strSelect = "SELECT Code FROM M_Notes_MainTranx WITH (NOLOCK) " & _
+                    "WHERE GroupCode = '" & clsData.GroupId & "' AND " & _
+                    "Fin_Notes_MainTranx_Code = '" & Replace(sFinCode, "'", "''") & "'"
+        dtsData = clsConnection.gf_ExecuteDataset(strSelect)
+        With dtsData
+            If .Tables.Count > 0 Then
+                dtbData = .Tables(0)
+                If dtbData.Rows.Count > 0 Then
+                    ' Only the first matching row is used.
+                    gf_RetrieveExistingCode = dtbData.Rows(0).Item("Code")
                 End If
-            End With
-        Catch ex As Exception
-            Throw
-        End Try
+            End If
+        End With
 
     End Function
 

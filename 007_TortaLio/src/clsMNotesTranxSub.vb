@@ -405,30 +405,26 @@ Public Class clsMNotesTranxSub
     ''' query throws, the error is passed on to the caller.
     ''' </summary>
     Private Function gf_RetrieveExistingCode(ByRef sFinCode As String) As String
-        Try
-            Dim dsExistingCode As DataSet
-            Dim sStrSQL As String
+        Dim dsExistingCode As DataSet
+        Dim sStrSQL As String
 
-            gf_RetrieveExistingCode = ""
+        gf_RetrieveExistingCode = ""
 
-            dsExistingCode = New DataSet
+        dsExistingCode = New DataSet
 
-            sStrSQL = "SELECT Code FROM M_Notes_SubTranx WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "' AND Fin_Notes_SubTranx_Code = '" & sFinCode.Replace("'", "''") & "'"
+        sStrSQL = "SELECT Code FROM M_Notes_SubTranx WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "' AND Fin_Notes_SubTranx_Code = '" & sFinCode.Replace("'", "''") & "'"
 
-            dsExistingCode = gf_ExecuteDataset(sStrSQL)
+        dsExistingCode = gf_ExecuteDataset(sStrSQL)
 
-            With dsExistingCode
-                If .Tables.Count > 0 Then
-                    With .Tables(0)
-                        If .Rows.Count > 0 Then
-                            gf_RetrieveExistingCode = CStr(.Rows(0).Item("Code"))
-                        End If
-                    End With
-                End If
-            End With
-        Catch ex As Exception
-            Throw
-        End Try
+        With dsExistingCode
+            If .Tables.Count > 0 Then
+                With .Tables(0)
+                    If .Rows.Count > 0 Then
+                        gf_RetrieveExistingCode = CStr(.Rows(0).Item("Code"))
+                    End If
+                End With
+            End If
+        End With
     End Function
 
     ''' <summary>
