@@ -1140,55 +1140,49 @@ Public Class clsTrxKeyFinancial_JEntry
         ' code or any error is passed on to the caller.
         Dim sSqlString As String
         Dim iFinCode As Integer
-        Dim ex As Exception
 
-        Try
-            gf_Validate = True
+        gf_Validate = True
 
 
-            If sFinCode = "" Then
-                iFinCode = 0
-            Else
-                iFinCode = CInt(sFinCode)
-            End If
+        If sFinCode = "" Then
+            iFinCode = 0
+        Else
+            iFinCode = CInt(sFinCode)
+        End If
 
-            sSqlString = "SELECT JournalNo FROM Trx_BI_KeyFinancial_Journal_Main WITH (NOLOCK) " & _
-            "WHERE GroupCode = '" & GroupId & "' AND JournalNo = '" & txtJournalNo.Text.Replace("'", "''") & _
-            "'"
+        sSqlString = "SELECT JournalNo FROM Trx_BI_KeyFinancial_Journal_Main WITH (NOLOCK) " & _
+        "WHERE GroupCode = '" & GroupId & "' AND JournalNo = '" & txtJournalNo.Text.Replace("'", "''") & _
+        "'"
 
-            ' A code above zero excludes the journal itself, so saving an unchanged number passes.
-            If iFinCode > 0 Then
-                sSqlString = sSqlString & " AND Fin_BI_KeyFinan_Journal_Code <> " & iFinCode & ""
-            End If
+        ' A code above zero excludes the journal itself, so saving an unchanged number passes.
+        If iFinCode > 0 Then
+            sSqlString = sSqlString & " AND Fin_BI_KeyFinan_Journal_Code <> " & iFinCode & ""
+        End If
 
-            dsCode = gf_ExecuteDataset(sSqlString)
+        dsCode = gf_ExecuteDataset(sSqlString)
 
-            'checks for valid record id.
-            With dsCode
+        'checks for valid record id.
+        With dsCode
 
-                If .Tables.Count > 0 Then
+            If .Tables.Count > 0 Then
 
-                    Dim dtCode As DataTable
-                    dtCode = dsCode.Tables(0)
+                Dim dtCode As DataTable
+                dtCode = dsCode.Tables(0)
 
-                    If dtCode.Rows.Count > 0 Then
+                If dtCode.Rows.Count > 0 Then
 
-                        'Return false if the journal no is duplicate.
-                        gf_Validate = False
+                    'Return false if the journal no is duplicate.
+                    gf_Validate = False
 
-                        Exit Function
+                    Exit Function
 
-                    End If ' if .Rows.count > 0
+                End If ' if .Rows.count > 0
 
-                    dtCode = Nothing
+                dtCode = Nothing
 
-                End If ' If .Tables.Count > 0 Then
+            End If ' If .Tables.Count > 0 Then
 
-            End With
-
-        Catch ex
-            Throw
-        End Try
+        End With
 
 
     End Function
