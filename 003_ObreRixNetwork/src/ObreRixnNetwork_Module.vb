@@ -594,9 +594,6 @@ Public Class clsConnection
                         Using objFileStream
                             'Read xml into dataset
                             ds.ReadXml(objFileStream)
-
-                            'Close file stream
-                            objFileStream.Close()
                         End Using
 
                         dt = ds.Tables(ds.Tables.IndexOf("FMerge_Instance"))

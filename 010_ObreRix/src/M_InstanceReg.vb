@@ -104,7 +104,6 @@ Public Class M_InstanceReg
             fs = New FileStream(sReadFilePath, FileMode.Open)
             Using fs
                 dsetFm8.ReadXml(fs)
-                fs.Close()
             End Using
             dtblInstant = dsetFm8.Tables(dsetFm8.Tables.IndexOf("FMerge_Instance"))
 
