@@ -54,8 +54,8 @@ Public Class M_CompanySelection
                 ' Initialize Form.
                 .gf_IntializeForm(Me.dgvCoSelection, gLoginId, chkShowAll, sUserGroupId)
             End With
-            bIsFormLoad = False                             ' Set Form Load = False.
         Catch ex As Exception
+        Finally
             bIsFormLoad = False                             ' Set Form Load = False.
         End Try
     End Sub
