@@ -81,15 +81,12 @@ Partial Public Class Trx_GoodwillScheduleGainLoss
             pclsWAcquisitionGoodwill.gf_IntializeForm(cboOriPerentageShareHolding, cboEntity.Text("Fin_Entity_Main_Code"))
             cboPerentageShareHolding.Enabled = True
             cboOriPerentageShareHolding.Enabled = True
-            dgTB1.Enabled = False
-            dgTB2.Enabled = False
-            dgResult1.Enabled = False
         Else
             cboPerentageShareHolding.Enabled = False
-            dgTB1.Enabled = False
-            dgTB2.Enabled = False
-            dgResult1.Enabled = False
         End If
+        dgTB1.Enabled = False
+        dgTB2.Enabled = False
+        dgResult1.Enabled = False
         ' The shareholding is cleared so that a holding from the previous subsidiary is never
         ' kept. If this raises cboPerentageShareHolding_TextChanged, that handler decides the grid
         ' state again.

@@ -18,28 +18,19 @@ Partial Public Class Trx_GoodwillScheduleMain
             cboPerentageShareHolding.Enabled = True
             pclsWAcquisitionGoodwill.gf_IntializeForm(Me.cboPercentageInv, cboEntity.Text("Fin_Entity_Main_Code"))
             cboPercentageInv.Enabled = True
-            dgTB1.Enabled = False
-            dgTB2.Enabled = False
-            dgResult1.Enabled = False
-            dgResult3.Enabled = False
-            dgResult4.Enabled = False
-            dgResult5.Enabled = False
-            dgResult6.Enabled = False
-            dgResult7.Enabled = False
-            dgResult8.Enabled = False
         Else
             cboPerentageShareHolding.Enabled = False
             cboPercentageInv.Enabled = False
-            dgTB1.Enabled = False
-            dgTB2.Enabled = False
-            dgResult1.Enabled = False
-            dgResult3.Enabled = False
-            dgResult4.Enabled = False
-            dgResult5.Enabled = False
-            dgResult6.Enabled = False
-            dgResult7.Enabled = False
-            dgResult8.Enabled = False
         End If
+        dgTB1.Enabled = False
+        dgTB2.Enabled = False
+        dgResult1.Enabled = False
+        dgResult3.Enabled = False
+        dgResult4.Enabled = False
+        dgResult5.Enabled = False
+        dgResult6.Enabled = False
+        dgResult7.Enabled = False
+        dgResult8.Enabled = False
         ' Both percentages are blanked whichever branch ran, so a percentage picked for the
         ' previous entity is never carried over to the new one.
         cboPerentageShareHolding.Text = ""

@@ -68,15 +68,12 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
             ' keyed by its Fin_Entity_Main_Code.
             pclsWAcquisitionGoodwill.gf_IntializeForm(cboPerentageShareHolding, cboEntity.Text("Fin_Entity_Main_Code"))
             cboPerentageShareHolding.Enabled = True
-            dgTB1.Enabled = False
-            dgResult1.Enabled = False
-            dgResult2.Enabled = False
         Else
             cboPerentageShareHolding.Enabled = False
-            dgTB1.Enabled = False
-            dgResult1.Enabled = False
-            dgResult2.Enabled = False
         End If
+        dgTB1.Enabled = False
+        dgResult1.Enabled = False
+        dgResult2.Enabled = False
 
 
         ' Clearing the holding here also covers the case where an entity was picked, because the
