@@ -297,12 +297,9 @@ Public Class Rpt_Reports_ISTB
             clsExtended.gf_retrieveLookUpPeriod(cboFromPeriod, lblFromPeriod.Text)
             cboFromPeriod.Focus()
             cboEntity.Enabled = True
-            chkCompare.Checked = (rd.Name = "rdAnalysisQuarterly")
-            chkCompare.Enabled = False
-        Else
-            chkCompare.Checked = False
-            chkCompare.Enabled = False
         End If
+        chkCompare.Checked = False
+        chkCompare.Enabled = False
     End Sub
 
 End Class
