@@ -260,7 +260,7 @@ Public Class Trx_AdditionalSegmentation
         With Me.dgvDetails
             If bIsLoadForm = False Then
                 If Me.dgvDetails.SelectedCells.Count > 0 AndAlso (Me.dgvDetails.SelectedCells(0).ColumnIndex = 0 Or Me.dgvDetails.SelectedCells(0).ColumnIndex = 1) Then
-                    If Convert.ToString(Me.dgvDetails.SelectedCells(0).Value) <> "" Or Convert.ToString(Me.dgvDetails.SelectedCells(0).Value) <> "" Then
+                    If Convert.ToString(Me.dgvDetails.SelectedCells(0).Value) <> "" Then
                         bCellIsChange = True
                     End If
                 End If

@@ -261,7 +261,7 @@ Public Class Trx_JournalEntry_Template
                 If .SelectedCells(0).ColumnIndex = 0 Or .SelectedCells(0).ColumnIndex = 1 Then
                     ' Only a non-empty value in account columns 0 or 1 sets the flag. Clearing an
                     ' account cell does not.
-                    If (Convert.ToString(.SelectedCells(0).Value) <> "" Or Convert.ToString(.SelectedCells(0).Value) <> "") Then
+                    If Convert.ToString(.SelectedCells(0).Value) <> "" Then
                         bCellIsChange = True
                     End If
                 End If
