@@ -937,7 +937,6 @@ Public Class clsTrxBudget_JEntry
         Dim dsGeneral As DataSet
         Dim ptblDataList As DataTable
 
-        Try
             gf_Validate = True
 
             If sFinCode = "" Then
@@ -969,10 +968,6 @@ Public Class clsTrxBudget_JEntry
                 End If
 
             End With
-
-        Catch ex As Exception
-            Throw
-        End Try
 
 
     End Function
