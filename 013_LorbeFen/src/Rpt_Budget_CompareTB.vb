@@ -275,14 +275,10 @@ Public Class Rpt_Budget_CompareTB
                     cboEntity.Enabled = True
                 End If
             End If
-            ' Only the quarterly analysis mode forces the preceding-year comparison on.
-            If prdTemp.Name = "rdAnalysisQuarterly" Then
-                chkCompare.Checked = True
-                chkCompare.Enabled = False
-            Else
-                chkCompare.Checked = False
-                chkCompare.Enabled = False
-            End If
+            ' Only the quarterly analysis mode forces the preceding-year comparison on; the box
+            ' stays locked either way.
+            chkCompare.Checked = (prdTemp.Name = "rdAnalysisQuarterly")
+            chkCompare.Enabled = False
         Else
             chkCompare.Checked = False
             chkCompare.Enabled = False
