@@ -325,28 +325,24 @@ Public Class clsExportGroup
     Private Function gf_ProcessReport(ByRef cboFromPeriod As FMerge_LookUp, _
                                     ByRef cboToPeriod As FMerge_LookUp, _
                                     ByRef cboEntity As FMerge_LookUp) As DataSet
-        Try
-            Dim InParamgGroup As New SqlParameter("@FinGroup", SqlDbType.Int)
-            Dim InParamEntity As New SqlParameter("@FinEntity", SqlDbType.Int)
-            Dim InParamFromPeriod As New SqlParameter("@FinFromPeriod", SqlDbType.Int)
-            Dim InParamToPeriod As New SqlParameter("@FinToPeriod", SqlDbType.Int)
-            Dim InParamLevel As New SqlParameter("@intLevel", SqlDbType.Int)
+        Dim InParamgGroup As New SqlParameter("@FinGroup", SqlDbType.Int)
+        Dim InParamEntity As New SqlParameter("@FinEntity", SqlDbType.Int)
+        Dim InParamFromPeriod As New SqlParameter("@FinFromPeriod", SqlDbType.Int)
+        Dim InParamToPeriod As New SqlParameter("@FinToPeriod", SqlDbType.Int)
+        Dim InParamLevel As New SqlParameter("@intLevel", SqlDbType.Int)
 
 
-            InParamgGroup.Value = gCompanyCode
-            InParamEntity.Value = cboEntity.Text("Fin_Entity_Main_Code")
-            InParamFromPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
-            InParamToPeriod.Value = cboToPeriod.Text("Fin_Period_Code")
-            InParamLevel.Value = "4"
+        InParamgGroup.Value = gCompanyCode
+        InParamEntity.Value = cboEntity.Text("Fin_Entity_Main_Code")
+        InParamFromPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
+        InParamToPeriod.Value = cboToPeriod.Text("Fin_Period_Code")
+        InParamLevel.Value = "4"
 
-            Dim ds As DataSet
-            ds = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Movement_Export_Group", InParamgGroup, InParamEntity, InParamFromPeriod, InParamToPeriod, InParamLevel)
+        Dim ds As DataSet
+        ds = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Movement_Export_Group", InParamgGroup, InParamEntity, InParamFromPeriod, InParamToPeriod, InParamLevel)
 
-            ds.Tables(0).TableName = "TB"
-            Return ds
-        Catch ex As Exception
-            Throw
-        End Try
+        ds.Tables(0).TableName = "TB"
+        Return ds
     End Function
 
     ''' <summary>
@@ -355,51 +351,43 @@ Public Class clsExportGroup
     Private Function gf_ProcessReportSegment(ByRef cboFromPeriod As FMerge_LookUp, _
                                    ByRef cboToPeriod As FMerge_LookUp, _
                                    ByRef cboEntity As FMerge_LookUp) As DataSet
-        Try
-            Dim InParamgGroup As New SqlParameter("@FinGroup", SqlDbType.Int)
-            Dim InParamEntity As New SqlParameter("@FinEntity", SqlDbType.Int)
-            Dim InParamFromPeriod As New SqlParameter("@FinFromPeriod", SqlDbType.Int)
-            Dim InParamToPeriod As New SqlParameter("@FinToPeriod", SqlDbType.Int)
-            Dim InParamLevel As New SqlParameter("@intLevel", SqlDbType.Int)
+        Dim InParamgGroup As New SqlParameter("@FinGroup", SqlDbType.Int)
+        Dim InParamEntity As New SqlParameter("@FinEntity", SqlDbType.Int)
+        Dim InParamFromPeriod As New SqlParameter("@FinFromPeriod", SqlDbType.Int)
+        Dim InParamToPeriod As New SqlParameter("@FinToPeriod", SqlDbType.Int)
+        Dim InParamLevel As New SqlParameter("@intLevel", SqlDbType.Int)
 
 
-            InParamgGroup.Value = gCompanyCode
-            InParamEntity.Value = cboEntity.Text("Fin_Entity_Main_Code")
-            InParamFromPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
-            InParamToPeriod.Value = cboToPeriod.Text("Fin_Period_Code")
-            InParamLevel.Value = "4"
+        InParamgGroup.Value = gCompanyCode
+        InParamEntity.Value = cboEntity.Text("Fin_Entity_Main_Code")
+        InParamFromPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
+        InParamToPeriod.Value = cboToPeriod.Text("Fin_Period_Code")
+        InParamLevel.Value = "4"
 
-            Dim ds As DataSet
-            ds = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Movement_Export_GroupSegment", InParamgGroup, InParamEntity, InParamFromPeriod, InParamToPeriod, InParamLevel)
+        Dim ds As DataSet
+        ds = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Movement_Export_GroupSegment", InParamgGroup, InParamEntity, InParamFromPeriod, InParamToPeriod, InParamLevel)
 
-            ds.Tables(0).TableName = "TBSegment"
-            Return ds
-        Catch ex As Exception
-            Throw
-        End Try
+        ds.Tables(0).TableName = "TBSegment"
+        Return ds
     End Function
     Private Function gf_ProcessReportOCI(ByRef cboFromPeriod As FMerge_LookUp, _
                                 ByRef cboToPeriod As FMerge_LookUp, _
                                 ByRef cboEntity As FMerge_LookUp) As DataSet
-        Try
-            Dim InParamgGroup As New SqlParameter("@GroupCode", SqlDbType.Int)
-            Dim InParamEntity As New SqlParameter("@EntityCode", SqlDbType.Int)
-            Dim InParamFromPeriod As New SqlParameter("@FinFromPeriod", SqlDbType.Int)
-            Dim InParamToPeriod As New SqlParameter("@FinToPeriod", SqlDbType.Int)
+        Dim InParamgGroup As New SqlParameter("@GroupCode", SqlDbType.Int)
+        Dim InParamEntity As New SqlParameter("@EntityCode", SqlDbType.Int)
+        Dim InParamFromPeriod As New SqlParameter("@FinFromPeriod", SqlDbType.Int)
+        Dim InParamToPeriod As New SqlParameter("@FinToPeriod", SqlDbType.Int)
 
-            InParamgGroup.Value = gCompanyCode
-            InParamEntity.Value = cboEntity.Text("Fin_Entity_Main_Code")
-            InParamFromPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
-            InParamToPeriod.Value = cboToPeriod.Text("Fin_Period_Code")
+        InParamgGroup.Value = gCompanyCode
+        InParamEntity.Value = cboEntity.Text("Fin_Entity_Main_Code")
+        InParamFromPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
+        InParamToPeriod.Value = cboToPeriod.Text("Fin_Period_Code")
 
-            Dim ds As DataSet
-            ds = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Movement_Export_OCIGroup", InParamgGroup, InParamEntity, InParamFromPeriod, InParamToPeriod)
+        Dim ds As DataSet
+        ds = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Movement_Export_OCIGroup", InParamgGroup, InParamEntity, InParamFromPeriod, InParamToPeriod)
 
-            ds.Tables(0).TableName = "TBOCI"
-            Return ds
-        Catch ex As Exception
-            Throw
-        End Try
+        ds.Tables(0).TableName = "TBOCI"
+        Return ds
     End Function
     ''' <summary>
     ''' Passes no level parameter. The first result table is named "TBSegmentYTD".
@@ -407,25 +395,21 @@ Public Class clsExportGroup
     Private Function gf_ProcessReportSegmentYTD(ByRef cboFromPeriod As FMerge_LookUp, _
                                   ByRef cboToPeriod As FMerge_LookUp, _
                                   ByRef cboEntity As FMerge_LookUp) As DataSet
-        Try
-            Dim InParamgGroup As New SqlParameter("@FinGroup", SqlDbType.Int)
-            Dim InParamEntity As New SqlParameter("@FinEntity", SqlDbType.Int)
-            Dim InParamFromPeriod As New SqlParameter("@FinFromPeriod", SqlDbType.Int)
-            Dim InParamToPeriod As New SqlParameter("@FinToPeriod", SqlDbType.Int)
+        Dim InParamgGroup As New SqlParameter("@FinGroup", SqlDbType.Int)
+        Dim InParamEntity As New SqlParameter("@FinEntity", SqlDbType.Int)
+        Dim InParamFromPeriod As New SqlParameter("@FinFromPeriod", SqlDbType.Int)
+        Dim InParamToPeriod As New SqlParameter("@FinToPeriod", SqlDbType.Int)
 
-            InParamgGroup.Value = gCompanyCode
-            InParamEntity.Value = cboEntity.Text("Fin_Entity_Main_Code")
-            InParamFromPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
-            InParamToPeriod.Value = cboToPeriod.Text("Fin_Period_Code")
+        InParamgGroup.Value = gCompanyCode
+        InParamEntity.Value = cboEntity.Text("Fin_Entity_Main_Code")
+        InParamFromPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
+        InParamToPeriod.Value = cboToPeriod.Text("Fin_Period_Code")
 
-            Dim ds As DataSet
-            ds = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Movement_Export_GroupSegmentYTD", InParamgGroup, InParamEntity, InParamFromPeriod, InParamToPeriod)
+        Dim ds As DataSet
+        ds = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Movement_Export_GroupSegmentYTD", InParamgGroup, InParamEntity, InParamFromPeriod, InParamToPeriod)
 
-            ds.Tables(0).TableName = "TBSegmentYTD"
-            Return ds
-        Catch ex As Exception
-            Throw
-        End Try
+        ds.Tables(0).TableName = "TBSegmentYTD"
+        Return ds
     End Function
     ''' <summary>
     ''' Fetches the entity hierarchy of the selected group as at the selected period, with Nested

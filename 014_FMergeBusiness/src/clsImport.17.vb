@@ -570,57 +570,52 @@ Partial Public Class clsImport
         Dim dt As DataTable
         Dim drRow() As DataRow
 
-        Try
-            If sFinBudgetPlanCode = "" Then
-                ' The string "0" is converted implicitly to the Integer 0.
-                pf_BudgetPlanCode = "0"
-                Exit Function
-            End If
+        If sFinBudgetPlanCode = "" Then
+            ' The string "0" is converted implicitly to the Integer 0.
+            pf_BudgetPlanCode = "0"
+            Exit Function
+        End If
 
-            If dtMBudgetPlan.Rows.Count > 0 Then
-                ' Only the first matching saved plan row is used if the code appears more than
-                ' once.
-                drRow = dtMBudgetPlan.Select("Fin_BudgetPlan_Code = '" & sFinBudgetPlanCode & "'")
-                If drRow.Length > 0 Then
+        If dtMBudgetPlan.Rows.Count > 0 Then
+            ' Only the first matching saved plan row is used if the code appears more than
+            ' once.
+            drRow = dtMBudgetPlan.Select("Fin_BudgetPlan_Code = '" & sFinBudgetPlanCode & "'")
+            If drRow.Length > 0 Then
 
-                    If IsDBStrNull(drRow(0).Item("Fin_New_BudgetPlan_Code")) = "" Then
+                If IsDBStrNull(drRow(0).Item("Fin_New_BudgetPlan_Code")) = "" Then
 
-                        ' Single quotes in the saved values are doubled so they fit inside the SQL
-                        ' string literals. The match must be exact on all three fields.
-                        ls_Sql = "SELECT * FROM M_BudgetPlan WITH (NOLOCK) WHERE GroupCode = '" & gCompanyCode & "' AND " & _
-                                 "      Code = '" & IsDBStrNull(drRow(0).Item("Code")).Replace("'", "''") & "' AND " & _
-                                 "      Description = '" & IsDBStrNull(drRow(0).Item("Description")).Replace("'", "''") & "' AND " & _
-                                 "      BudgetType = '" & IsDBStrNull(drRow(0).Item("BudgetType")).Replace("'", "''") & "'"
-                        ds = gf_ExecuteDataset(ls_Sql)
-                        With ds
-                            If .Tables.Count > 0 Then
-                                dt = .Tables(0)
-                                If dt.Rows.Count > 0 Then
-                                    ' When several existing plans match, the first row the server
-                                    ' returns is taken.
-                                    pf_BudgetPlanCode = dt.Rows(0).Item("Fin_BudgetPlan_Code")
-                                Else
-                                    pf_BudgetPlanCode = 0
-                                End If
-                                dt = Nothing
-
+                    ' Single quotes in the saved values are doubled so they fit inside the SQL
+                    ' string literals. The match must be exact on all three fields.
+                    ls_Sql = "SELECT * FROM M_BudgetPlan WITH (NOLOCK) WHERE GroupCode = '" & gCompanyCode & "' AND " & _
+                             "      Code = '" & IsDBStrNull(drRow(0).Item("Code")).Replace("'", "''") & "' AND " & _
+                             "      Description = '" & IsDBStrNull(drRow(0).Item("Description")).Replace("'", "''") & "' AND " & _
+                             "      BudgetType = '" & IsDBStrNull(drRow(0).Item("BudgetType")).Replace("'", "''") & "'"
+                    ds = gf_ExecuteDataset(ls_Sql)
+                    With ds
+                        If .Tables.Count > 0 Then
+                            dt = .Tables(0)
+                            If dt.Rows.Count > 0 Then
+                                ' When several existing plans match, the first row the server
+                                ' returns is taken.
+                                pf_BudgetPlanCode = dt.Rows(0).Item("Fin_BudgetPlan_Code")
                             Else
                                 pf_BudgetPlanCode = 0
                             End If
-                        End With
-                    Else
-                        pf_BudgetPlanCode = drRow(0).Item("Fin_New_BudgetPlan_Code")
-                    End If
+                            dt = Nothing
+
+                        Else
+                            pf_BudgetPlanCode = 0
+                        End If
+                    End With
                 Else
-                    pf_BudgetPlanCode = 0
+                    pf_BudgetPlanCode = drRow(0).Item("Fin_New_BudgetPlan_Code")
                 End If
             Else
                 pf_BudgetPlanCode = 0
             End If
-
-        Catch ex As Exception
-            Throw
-        End Try
+        Else
+            pf_BudgetPlanCode = 0
+        End If
     End Function
 
 #End Region

@@ -132,33 +132,28 @@ Partial Public Class clsImport
     ''' passed on to the caller.
     ''' </summary>
     Private Function pf_SubCat(ByRef sSubCategoryCode As String, ByRef sDescription As String) As Integer
-        Try
-            Dim strSQL As String
-            strSQL = "Finproc_M_CashFlow_SubCategory_ImportSelect"
-            Dim ldataset As DataSet
-            Dim p_GroupCode As New SqlParameter("@GroupCode", SqlDbType.Int)
-            Dim p_SubCode As New SqlParameter("@SubCode", SqlDbType.NVarChar, 20)
-            Dim p_Desc As New SqlParameter("@Desc", SqlDbType.NVarChar, 100)
+        Dim strSQL As String
+        strSQL = "Finproc_M_CashFlow_SubCategory_ImportSelect"
+        Dim ldataset As DataSet
+        Dim p_GroupCode As New SqlParameter("@GroupCode", SqlDbType.Int)
+        Dim p_SubCode As New SqlParameter("@SubCode", SqlDbType.NVarChar, 20)
+        Dim p_Desc As New SqlParameter("@Desc", SqlDbType.NVarChar, 100)
 
-            ' An empty code returns 0 without a database call.
-            If sSubCategoryCode = "" Then
-                pf_SubCat = 0
-                Exit Function
-            End If
-            p_GroupCode.Value = gCompanyCode
-            p_SubCode.Value = sSubCategoryCode
-            p_Desc.Value = sDescription
+        ' An empty code returns 0 without a database call.
+        If sSubCategoryCode = "" Then
+            pf_SubCat = 0
+            Exit Function
+        End If
+        p_GroupCode.Value = gCompanyCode
+        p_SubCode.Value = sSubCategoryCode
+        p_Desc.Value = sDescription
 
-            ldataset = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, strSQL, p_GroupCode, p_SubCode, p_Desc)
+        ldataset = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, strSQL, p_GroupCode, p_SubCode, p_Desc)
 
-            ' When no row comes back, the function returns the Integer default of 0.
-            If ldataset.Tables(0).Rows.Count > 0 Then
-                pf_SubCat = ldataset.Tables(0).Rows(0).Item("Fin_SubCategoryCode")
-            End If
-
-        Catch ex As Exception
-            Throw
-        End Try
+        ' When no row comes back, the function returns the Integer default of 0.
+        If ldataset.Tables(0).Rows.Count > 0 Then
+            pf_SubCat = ldataset.Tables(0).Rows(0).Item("Fin_SubCategoryCode")
+        End If
     End Function
 
 #End Region

@@ -187,57 +187,52 @@ Err_Handler:
         Dim sPar_AccTypeCode, sPar_Desc, spar_Group, sPar_FinType As SqlParameter
 
         Dim drTemp() As DataRow
-        Try
-            sSQLSelect = "Finproc_M_AccountType_ImportSelect"
+        sSQLSelect = "Finproc_M_AccountType_ImportSelect"
 
-            ' An empty code returns "0" without running any query.
-            If sFinAccTypeCode = "" Then
-                pf_AccTypeCode = 0
-                Exit Function
-            End If
+        ' An empty code returns "0" without running any query.
+        If sFinAccTypeCode = "" Then
+            pf_AccTypeCode = 0
+            Exit Function
+        End If
 
-            '***Find in temp table***
-            If dtAccountType.Rows.Count > 0 Then
-                drTemp = dtAccountType.Select("Fin_AccountTypeCode = '" & sFinAccTypeCode & "'")
+        '***Find in temp table***
+        If dtAccountType.Rows.Count > 0 Then
+            drTemp = dtAccountType.Select("Fin_AccountTypeCode = '" & sFinAccTypeCode & "'")
 
-                If drTemp.Length > 0 Then
-                    spar_Group = New SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
-                    sPar_AccTypeCode = New SqlClient.SqlParameter("@AccountTypeCode", SqlDbType.NVarChar, 20)
-                    sPar_Desc = New SqlClient.SqlParameter("@Desc", SqlDbType.NVarChar, 100)
-                    sPar_FinType = New SqlClient.SqlParameter("@Fin_Type", SqlDbType.NVarChar, 100)
+            If drTemp.Length > 0 Then
+                spar_Group = New SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
+                sPar_AccTypeCode = New SqlClient.SqlParameter("@AccountTypeCode", SqlDbType.NVarChar, 20)
+                sPar_Desc = New SqlClient.SqlParameter("@Desc", SqlDbType.NVarChar, 100)
+                sPar_FinType = New SqlClient.SqlParameter("@Fin_Type", SqlDbType.NVarChar, 100)
 
-                    spar_Group.Value = gCompanyCode
+                spar_Group.Value = gCompanyCode
 
-                    sPar_AccTypeCode.Value = drTemp(0)("AccountTypeCode")
-                    sPar_Desc.Value = drTemp(0)("Description")
-                    sPar_FinType.Value = drTemp(0)("Fin_Type")
+                sPar_AccTypeCode.Value = drTemp(0)("AccountTypeCode")
+                sPar_Desc.Value = drTemp(0)("Description")
+                sPar_FinType.Value = drTemp(0)("Fin_Type")
 
-                    lDS = gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, sSQLSelect, New SqlParameter() {spar_Group, sPar_AccTypeCode, sPar_Desc, sPar_FinType})
+                lDS = gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, sSQLSelect, New SqlParameter() {spar_Group, sPar_AccTypeCode, sPar_Desc, sPar_FinType})
 
-                    With lDS
-                        If .Tables.Count > 0 Then
-                            With .Tables(0)
-                                If .Rows.Count > 0 Then
-                                    pf_AccTypeCode = .Rows(0)("Fin_AccountTypeCode")
-                                Else
-                                    pf_AccTypeCode = 0
-                                End If
-                            End With
-                        Else
-                            pf_AccTypeCode = 0
-                        End If
-                    End With
-                Else
-                    pf_AccTypeCode = 0
-                End If
+                With lDS
+                    If .Tables.Count > 0 Then
+                        With .Tables(0)
+                            If .Rows.Count > 0 Then
+                                pf_AccTypeCode = .Rows(0)("Fin_AccountTypeCode")
+                            Else
+                                pf_AccTypeCode = 0
+                            End If
+                        End With
+                    Else
+                        pf_AccTypeCode = 0
+                    End If
+                End With
             Else
                 pf_AccTypeCode = 0
             End If
-            '***Find in temp table***
-
-        Catch ex As Exception
-            Throw
-        End Try
+        Else
+            pf_AccTypeCode = 0
+        End If
+        '***Find in temp table***
 
     End Function
 

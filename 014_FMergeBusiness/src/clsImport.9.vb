@@ -208,67 +208,62 @@ Partial Public Class clsImport : Inherits clsData
     ''' unresolved, and "0" when there are no header rows. Errors pass to the caller.
     ''' </summary>
     Private Function pf_RatioCode(ByRef sFinRatioReport As String) As String
-        Try
-            pf_RatioCode = "0"
+        pf_RatioCode = "0"
 
-            Dim lDataset As DataSet
-            Dim lCustomRptCommand As SqlParameter
-            Dim lCustomRptDescription As SqlParameter
-            Dim lCustomRptType As SqlParameter
-            Dim dsView As DataSet
-            Dim dt As DataTable
-            Dim lSpName As String
-            Dim drArray() As DataRow
+        Dim lDataset As DataSet
+        Dim lCustomRptCommand As SqlParameter
+        Dim lCustomRptDescription As SqlParameter
+        Dim lCustomRptType As SqlParameter
+        Dim dsView As DataSet
+        Dim dt As DataTable
+        Dim lSpName As String
+        Dim drArray() As DataRow
 
-            lSpName = "Finproc_Trx_Ratio_Report_ImportSelect"
-            lDataset = New DataSet
+        lSpName = "Finproc_Trx_Ratio_Report_ImportSelect"
+        lDataset = New DataSet
 
-            If sFinRatioReport = "" Then
-                pf_RatioCode = ""
-                Exit Try
+        If sFinRatioReport = "" Then
+            pf_RatioCode = ""
+            Exit Function
+        End If
+
+        ' With no header rows the result stays "0". An empty input code gives "".
+        If dtRatioReport.Rows.Count > 0 Then
+            ' Fin_RatioReport is compared as quoted text in the DataTable filter expression,
+            ' and only the first matching header row is used.
+            drArray = dtRatioReport.Select("Fin_RatioReport = '" & sFinRatioReport & "'")
+
+            If drArray.Length > 0 Then
+                lCustomRptCommand = New SqlParameter("@GroupCode", SqlDbType.Int)
+                lCustomRptDescription = New SqlParameter("@Ratio_Rpt_Description", SqlDbType.NVarChar)
+                lCustomRptType = New SqlParameter("@Ratio_Rpt_Type", SqlDbType.NVarChar)
+
+                lCustomRptCommand.Value = gCompanyCode
+                lCustomRptDescription.Value = drArray(0).Item("Ratio_Rpt_Description")
+                lCustomRptType.Value = drArray(0).Item("Ratio_Rpt_Type")
+
+                lDataset = gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, lSpName, New SqlParameter() {lCustomRptCommand, lCustomRptDescription, lCustomRptType})
             End If
 
-            ' With no header rows the result stays "0". An empty input code gives "".
-            If dtRatioReport.Rows.Count > 0 Then
-                ' Fin_RatioReport is compared as quoted text in the DataTable filter expression,
-                ' and only the first matching header row is used.
-                drArray = dtRatioReport.Select("Fin_RatioReport = '" & sFinRatioReport & "'")
+            ' When no header row matched, lDataset is still the empty DataSet created above.
+            ' It has no tables, so the result is "".
+            dsView = lDataset
 
-                If drArray.Length > 0 Then
-                    lCustomRptCommand = New SqlParameter("@GroupCode", SqlDbType.Int)
-                    lCustomRptDescription = New SqlParameter("@Ratio_Rpt_Description", SqlDbType.NVarChar)
-                    lCustomRptType = New SqlParameter("@Ratio_Rpt_Type", SqlDbType.NVarChar)
-
-                    lCustomRptCommand.Value = gCompanyCode
-                    lCustomRptDescription.Value = drArray(0).Item("Ratio_Rpt_Description")
-                    lCustomRptType.Value = drArray(0).Item("Ratio_Rpt_Type")
-
-                    lDataset = gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, lSpName, New SqlParameter() {lCustomRptCommand, lCustomRptDescription, lCustomRptType})
-                End If
-
-                ' When no header row matched, lDataset is still the empty DataSet created above.
-                ' It has no tables, so the result is "".
-                dsView = lDataset
-
-                If Not lDataset Is Nothing Then
-                    If dsView.Tables.Count > 0 Then
-                        dt = dsView.Tables(0)
-                        If dt.Rows.Count > 0 Then
-                            pf_RatioCode = CStr(dt.Rows(0).Item("Fin_RatioReport"))
-                        Else
-                            pf_RatioCode = ""
-                        End If
-                        dt = Nothing
+            If Not lDataset Is Nothing Then
+                If dsView.Tables.Count > 0 Then
+                    dt = dsView.Tables(0)
+                    If dt.Rows.Count > 0 Then
+                        pf_RatioCode = CStr(dt.Rows(0).Item("Fin_RatioReport"))
                     Else
                         pf_RatioCode = ""
                     End If
-                    dsView = Nothing
+                    dt = Nothing
+                Else
+                    pf_RatioCode = ""
                 End If
+                dsView = Nothing
             End If
-
-        Catch ex As Exception
-            Throw
-        End Try
+        End If
 
     End Function
 

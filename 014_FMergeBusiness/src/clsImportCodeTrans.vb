@@ -42,15 +42,11 @@ Partial Public Class clsImport
     ''' and description; 0 when the backup does not hold it.
     ''' </summary>
     Private Function pf_SubCat(ByRef sFinSubCategoryCode As String) As Integer
-        Try
-            If sFinSubCategoryCode = "" Then Return 0
-            If Not dtSubCat.Columns.Contains("Fin_SubCategoryCode") Then Return 0
-            Dim drSubCat() As DataRow = dtSubCat.Select("Fin_SubCategoryCode = '" & sFinSubCategoryCode.Replace("'", "''") & "'")
-            If drSubCat.Length = 0 Then Return 0
-            Return pf_SubCat(clsExtended.IsDBStrNull(drSubCat(0)("SubCategoryCode")), clsExtended.IsDBStrNull(drSubCat(0)("Description")))
-        Catch ex As Exception
-            Throw
-        End Try
+        If sFinSubCategoryCode = "" Then Return 0
+        If Not dtSubCat.Columns.Contains("Fin_SubCategoryCode") Then Return 0
+        Dim drSubCat() As DataRow = dtSubCat.Select("Fin_SubCategoryCode = '" & sFinSubCategoryCode.Replace("'", "''") & "'")
+        If drSubCat.Length = 0 Then Return 0
+        Return pf_SubCat(clsExtended.IsDBStrNull(drSubCat(0)("SubCategoryCode")), clsExtended.IsDBStrNull(drSubCat(0)("Description")))
     End Function
 
 End Class

@@ -364,52 +364,47 @@ Partial Public Class clsJournalEntry
     ''' </summary>
     Private Overloads Function gf_Validate(ByRef sFinCode As String, ByRef txtJournalNo As FMerge_TextBox) As Boolean
 
-        Try
-            Dim iJournalCode As Integer
-            Dim Ds As DataSet
-            Dim strSql As String
+        Dim iJournalCode As Integer
+        Dim Ds As DataSet
+        Dim strSql As String
 
-            gf_Validate = True
+        gf_Validate = True
 
-            If sFinCode = "" Then
-                iJournalCode = 0
-            Else
-                ' The code arrives as a string and is converted to Integer, and "0" means a new
-                ' journal.
-                iJournalCode = sFinCode
+        If sFinCode = "" Then
+            iJournalCode = 0
+        Else
+            ' The code arrives as a string and is converted to Integer, and "0" means a new
+            ' journal.
+            iJournalCode = sFinCode
+        End If
+
+        ' When editing, the journal's own row is excluded from the duplicate search.
+        If iJournalCode > 0 Then
+
+            ' Single quotes are doubled so the group code and journal number stay inside their
+            ' SQL string literals.
+            strSql = "SELECT JournalNo FROM Trx_Journal_Main WITH (NOLOCK) WHERE GroupCode='" & Replace(gCompanyCode, "'", "''") & _
+                   "' AND Fin_JournalCode <> " & iJournalCode & _
+                   " AND JournalNo = '" & Replace(txtJournalNo.Text, "'", "''") & "'"
+
+        Else
+            strSql = "SELECT JournalNo FROM Trx_Journal_Main WITH (NOLOCK) WHERE GroupCode='" & Replace(gCompanyCode, "'", "''") & _
+                   "' AND  JournalNo = '" & Replace(txtJournalNo.Text, "'", "''") & "'"
+
+        End If
+
+        Ds = gf_ExecuteDataset(strSql)
+
+        With Ds
+            If .Tables.Count > 0 Then
+                With .Tables(0)
+                    If .Rows.Count > 0 Then
+                        gf_Validate = False
+                        Exit Function
+                    End If
+                End With
             End If
-
-            ' When editing, the journal's own row is excluded from the duplicate search.
-            If iJournalCode > 0 Then
-
-                ' Single quotes are doubled so the group code and journal number stay inside their
-                ' SQL string literals.
-                strSql = "SELECT JournalNo FROM Trx_Journal_Main WITH (NOLOCK) WHERE GroupCode='" & Replace(gCompanyCode, "'", "''") & _
-                       "' AND Fin_JournalCode <> " & iJournalCode & _
-                       " AND JournalNo = '" & Replace(txtJournalNo.Text, "'", "''") & "'"
-
-            Else
-                strSql = "SELECT JournalNo FROM Trx_Journal_Main WITH (NOLOCK) WHERE GroupCode='" & Replace(gCompanyCode, "'", "''") & _
-                       "' AND  JournalNo = '" & Replace(txtJournalNo.Text, "'", "''") & "'"
-
-            End If
-
-            Ds = gf_ExecuteDataset(strSql)
-
-            With Ds
-                If .Tables.Count > 0 Then
-                    With .Tables(0)
-                        If .Rows.Count > 0 Then
-                            gf_Validate = False
-                            Exit Function
-                        End If
-                    End With
-                End If
-            End With
-
-        Catch ex As Exception
-            Throw
-        End Try
+        End With
 
     End Function
 

@@ -115,27 +115,22 @@ Public Class clsRptTBRawData
     Private Function pf_GetPeriodDate(ByRef sPeriodCode As String, ByRef sDate As String) As Boolean
         Dim dstTemp As New DataSet
         Dim strSql As String
-        Try
-            ' Cleared first so that an empty string always means no matching period was found.
-            sDate = ""
-            ' CONVERT style 106 returns the start date as "dd mon yyyy" so CDate can parse it
-            ' later. Only the first column of the first row is read, and the period code has its
-            ' quotes doubled before it goes into the SQL.
-            strSql = "SELECT RTRIM(LTRIM(CONVERT(CHAR(25), StartDate, 106))) FROM M_Period WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "' AND Fin_Period_Code = '" & Replace(sPeriodCode, "'", "''") & "'"
-            dstTemp = gf_ExecuteDataset(strSql)
-            With dstTemp
-                If .Tables.Count > 0 Then
-                    With .Tables(0)
-                        If .Rows.Count > 0 Then
-                            sDate = .Rows(0).Item(0)
-                        End If
-                    End With
-                End If
-            End With
-
-        Catch ex As Exception
-            Throw
-        End Try
+        ' Cleared first so that an empty string always means no matching period was found.
+        sDate = ""
+        ' CONVERT style 106 returns the start date as "dd mon yyyy" so CDate can parse it
+        ' later. Only the first column of the first row is read, and the period code has its
+        ' quotes doubled before it goes into the SQL.
+        strSql = "SELECT RTRIM(LTRIM(CONVERT(CHAR(25), StartDate, 106))) FROM M_Period WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "' AND Fin_Period_Code = '" & Replace(sPeriodCode, "'", "''") & "'"
+        dstTemp = gf_ExecuteDataset(strSql)
+        With dstTemp
+            If .Tables.Count > 0 Then
+                With .Tables(0)
+                    If .Rows.Count > 0 Then
+                        sDate = .Rows(0).Item(0)
+                    End If
+                End With
+            End If
+        End With
     End Function
     ''' <summary>
     ''' Show master data on form

@@ -605,71 +605,65 @@ Public Class clsRpt_JournalListingBYCOA
         ' Seven slots, 0 to 6, one for each parameter built above.
         Dim spParam(6) As SqlClient.SqlParameter
 
-        Try
+        spRptDataGroupCodeParam = New SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
+        spRptDataFromYearCodeParam = New SqlClient.SqlParameter("@RptFromYearCode", SqlDbType.NVarChar, 20)
+        spRptDataFromPeriodCodeParam = New SqlClient.SqlParameter("@RptFromPeriodCode", SqlDbType.NVarChar, 20)
+        spRptDataToYearCodeParam = New SqlClient.SqlParameter("@RptToYearCode", SqlDbType.NVarChar, 20)
+        spRptDataToPeriodCodeParam = New SqlClient.SqlParameter("@RptToPeriodCode", SqlDbType.NVarChar, 20)
+        spRptDataEntityCodeParam = New SqlClient.SqlParameter("@RptEntityCode", SqlDbType.NVarChar, 20)
+        spRptDataTypeParam = New SqlClient.SqlParameter("@RptTBType", SqlDbType.NVarChar, 20)
 
-            spRptDataGroupCodeParam = New SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
-            spRptDataFromYearCodeParam = New SqlClient.SqlParameter("@RptFromYearCode", SqlDbType.NVarChar, 20)
-            spRptDataFromPeriodCodeParam = New SqlClient.SqlParameter("@RptFromPeriodCode", SqlDbType.NVarChar, 20)
-            spRptDataToYearCodeParam = New SqlClient.SqlParameter("@RptToYearCode", SqlDbType.NVarChar, 20)
-            spRptDataToPeriodCodeParam = New SqlClient.SqlParameter("@RptToPeriodCode", SqlDbType.NVarChar, 20)
-            spRptDataEntityCodeParam = New SqlClient.SqlParameter("@RptEntityCode", SqlDbType.NVarChar, 20)
-            spRptDataTypeParam = New SqlClient.SqlParameter("@RptTBType", SqlDbType.NVarChar, 20)
+        '- Set the parameter value
+        spRptDataGroupCodeParam.Value = gCompanyCode
 
-            '- Set the parameter value
-            spRptDataGroupCodeParam.Value = gCompanyCode
+        If Not cboFromYear.Text.Trim = "" Then
+            spRptDataFromYearCodeParam.Value = cboFromYear.Text("Fin_Year_Code")
+        Else
+            spRptDataFromYearCodeParam.Value = ""
+        End If
 
-            If Not cboFromYear.Text.Trim = "" Then
-                spRptDataFromYearCodeParam.Value = cboFromYear.Text("Fin_Year_Code")
-            Else
-                spRptDataFromYearCodeParam.Value = ""
-            End If
+        If Not cboFromPeriod.Text.Trim = "" Then
+            spRptDataFromPeriodCodeParam.Value = cboFromPeriod.Text("Fin_Period_Code")
+        Else
+            spRptDataFromPeriodCodeParam.Value = ""
+        End If
 
-            If Not cboFromPeriod.Text.Trim = "" Then
-                spRptDataFromPeriodCodeParam.Value = cboFromPeriod.Text("Fin_Period_Code")
-            Else
-                spRptDataFromPeriodCodeParam.Value = ""
-            End If
+        If Not cboToYear.Text.Trim = "" Then
+            spRptDataToYearCodeParam.Value = cboToYear.Text("Fin_Year_Code")
+        Else
+            spRptDataToYearCodeParam.Value = ""
+        End If
 
-            If Not cboToYear.Text.Trim = "" Then
-                spRptDataToYearCodeParam.Value = cboToYear.Text("Fin_Year_Code")
-            Else
-                spRptDataToYearCodeParam.Value = ""
-            End If
+        If Not cboToPeriod.Text.Trim = "" Then
+            spRptDataToPeriodCodeParam.Value = cboToPeriod.Text("Fin_Period_Code")
+        Else
+            spRptDataToPeriodCodeParam.Value = ""
+        End If
 
-            If Not cboToPeriod.Text.Trim = "" Then
-                spRptDataToPeriodCodeParam.Value = cboToPeriod.Text("Fin_Period_Code")
-            Else
-                spRptDataToPeriodCodeParam.Value = ""
-            End If
+        If Not cboEntity.Text.Trim = "" Then
+            spRptDataEntityCodeParam.Value = cboEntity.Text("Fin_Entity_Main_Code")
+        Else
+            spRptDataEntityCodeParam.Value = ""
+        End If
 
-            If Not cboEntity.Text.Trim = "" Then
-                spRptDataEntityCodeParam.Value = cboEntity.Text("Fin_Entity_Main_Code")
-            Else
-                spRptDataEntityCodeParam.Value = ""
-            End If
+        If Not cboType.Text.Trim = "" Then
+            ' @RptTBType takes the ParameterID from the 'EquityMovRateListing' list.
+            spRptDataTypeParam.Value = cboType.Text("ParameterID")
+        Else
+            spRptDataTypeParam.Value = ""
+        End If
 
-            If Not cboType.Text.Trim = "" Then
-                ' @RptTBType takes the ParameterID from the 'EquityMovRateListing' list.
-                spRptDataTypeParam.Value = cboType.Text("ParameterID")
-            Else
-                spRptDataTypeParam.Value = ""
-            End If
+        '-- For parameter binding
 
-            '-- For parameter binding
+        spParam(0) = spRptDataGroupCodeParam
+        spParam(1) = spRptDataFromYearCodeParam
+        spParam(2) = spRptDataFromPeriodCodeParam
+        spParam(3) = spRptDataToYearCodeParam
+        spParam(4) = spRptDataToPeriodCodeParam
+        spParam(5) = spRptDataEntityCodeParam
+        spParam(6) = spRptDataTypeParam
 
-            spParam(0) = spRptDataGroupCodeParam
-            spParam(1) = spRptDataFromYearCodeParam
-            spParam(2) = spRptDataFromPeriodCodeParam
-            spParam(3) = spRptDataToYearCodeParam
-            spParam(4) = spRptDataToPeriodCodeParam
-            spParam(5) = spRptDataEntityCodeParam
-            spParam(6) = spRptDataTypeParam
-
-            inDataset = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_EquityMovRateListing", spParam)
-
-        Catch ex As Exception
-            Throw
-        End Try
+        inDataset = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_EquityMovRateListing", spParam)
     End Sub
 
 End Class

@@ -346,79 +346,74 @@ Public Class clsTrxCOAMap
     ''' at least one row was removed.
     ''' </summary>
     Public Function gf_DeleteCheck(ByVal FinCOACode As String, ByVal AccSource As String, ByVal cboEntity As FMerge_LookUp, ByVal DeleteType As String, Optional ByRef ds As DataSet = Nothing) As Boolean
-        Try
-            Dim strSQL As String, dsResult As DataSet
-            ' For a "Row" delete, True means no import row was removed. For any other DeleteType
-            ' the bulk delete runs and the result is always True.
-            gf_DeleteCheck = True
+        Dim strSQL As String, dsResult As DataSet
+        ' For a "Row" delete, True means no import row was removed. For any other DeleteType
+        ' the bulk delete runs and the result is always True.
+        gf_DeleteCheck = True
 
-            strSQL = "SELECT * FROM Trx_COA_Summary WHERE GroupCode='" & SqlLiteral(gCompanyCode) & "' AND EntityCode='" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' "
+        strSQL = "SELECT * FROM Trx_COA_Summary WHERE GroupCode='" & SqlLiteral(gCompanyCode) & "' AND EntityCode='" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' "
 
-            ds = gf_ExecuteDataset(strSQL)
+        ds = gf_ExecuteDataset(strSQL)
 
-            ' With summary rows present, an account's import row is deleted only when its summed
-            ' Debit, Credit, ImportDebit and ImportCredit are all zero, so accounts carrying
-            ' balances stay. With no summary rows for the entity, the import rows are deleted with
-            ' no balance check.
-            With ds.Tables(0)
-                If .Rows.Count > 0 Then
-                    If DeleteType = "Row" Then
-                        strSQL = "DELETE FROM Trx_COAImport_TB " & _
-                        "WHERE Trx_COAImport_TB.AccSource=(Select Trx_COAMap.AccSource " & _
-                        "FROM Trx_COA_Summary WITH (NOLOCk) " & _
-                        " INNER JOIN Trx_COAMap WITH (NOLOCK) ON Trx_COA_Summary.Fin_COA_Code = Trx_COAMap.Fin_COA_Code " & _
-                        " Where Trx_COA_Summary.GroupCode='" & SqlLiteral(gCompanyCode) & "' AND  Trx_COAMap.GroupCode='" & SqlLiteral(gCompanyCode) & "' AND" & _
-                        " Trx_COA_Summary.EntityCode='" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' AND" & _
-                        " Trx_COAMap.EntityCode='" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' " & _
-                        " AND Trx_COAMap.AccSource='" & Replace(AccSource, "'", "''") & "' AND Trx_COA_Summary.Fin_COA_Code='" & Replace(FinCOACode, "'", "''") & _
-                        "' AND Trx_COAMap.Fin_COA_Code = '" & Replace(FinCOACode, "'", "''") & "' GROUP BY Trx_COAMap.AccSource,Trx_COAMap.Fin_COA_Code HAVING " & _
-                        "(ISNULL(SUM(Trx_COA_Summary.Debit),0)=0 AND ISNULL(SUM(Trx_COA_Summary.Credit),0)=0 AND ISNULL(SUM(Trx_COA_Summary.ImportDebit),0)=0 AND ISNULL(SUM(Trx_COA_Summary.ImportCredit),0)=0))" & _
-                        " AND Trx_COAImport_TB.GroupCode='" & SqlLiteral(gCompanyCode) & "' AND Trx_COAImport_TB.EntityCode='" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "'" & _
-                        "SELECT @@ROWCOUNT AS RowAffected "
-                        dsResult = gf_ExecuteDataset(strSQL)
-                        With dsResult.Tables(0)
-                            If .Rows.Count > 0 Then
-                                If .Rows(0)!RowAffected > 0 Then
-                                    gf_DeleteCheck = False
-                                    Exit Function
-                                End If
+        ' With summary rows present, an account's import row is deleted only when its summed
+        ' Debit, Credit, ImportDebit and ImportCredit are all zero, so accounts carrying
+        ' balances stay. With no summary rows for the entity, the import rows are deleted with
+        ' no balance check.
+        With ds.Tables(0)
+            If .Rows.Count > 0 Then
+                If DeleteType = "Row" Then
+                    strSQL = "DELETE FROM Trx_COAImport_TB " & _
+                    "WHERE Trx_COAImport_TB.AccSource=(Select Trx_COAMap.AccSource " & _
+                    "FROM Trx_COA_Summary WITH (NOLOCk) " & _
+                    " INNER JOIN Trx_COAMap WITH (NOLOCK) ON Trx_COA_Summary.Fin_COA_Code = Trx_COAMap.Fin_COA_Code " & _
+                    " Where Trx_COA_Summary.GroupCode='" & SqlLiteral(gCompanyCode) & "' AND  Trx_COAMap.GroupCode='" & SqlLiteral(gCompanyCode) & "' AND" & _
+                    " Trx_COA_Summary.EntityCode='" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' AND" & _
+                    " Trx_COAMap.EntityCode='" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' " & _
+                    " AND Trx_COAMap.AccSource='" & Replace(AccSource, "'", "''") & "' AND Trx_COA_Summary.Fin_COA_Code='" & Replace(FinCOACode, "'", "''") & _
+                    "' AND Trx_COAMap.Fin_COA_Code = '" & Replace(FinCOACode, "'", "''") & "' GROUP BY Trx_COAMap.AccSource,Trx_COAMap.Fin_COA_Code HAVING " & _
+                    "(ISNULL(SUM(Trx_COA_Summary.Debit),0)=0 AND ISNULL(SUM(Trx_COA_Summary.Credit),0)=0 AND ISNULL(SUM(Trx_COA_Summary.ImportDebit),0)=0 AND ISNULL(SUM(Trx_COA_Summary.ImportCredit),0)=0))" & _
+                    " AND Trx_COAImport_TB.GroupCode='" & SqlLiteral(gCompanyCode) & "' AND Trx_COAImport_TB.EntityCode='" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "'" & _
+                    "SELECT @@ROWCOUNT AS RowAffected "
+                    dsResult = gf_ExecuteDataset(strSQL)
+                    With dsResult.Tables(0)
+                        If .Rows.Count > 0 Then
+                            If .Rows(0)!RowAffected > 0 Then
+                                gf_DeleteCheck = False
+                                Exit Function
                             End If
-                        End With
-                    Else
-                        strSQL = "DELETE Trx_COAImport_TB FROM (SELECT Trx_COAMap.AccSource " & _
-                        " FROM Trx_COA_Summary WITH (NOLOCk) INNER JOIN Trx_COAMap WITH (NOLOCK) ON Trx_COA_Summary.Fin_COA_Code = Trx_COAMap.Fin_COA_Code " & _
-                        " Where Trx_COA_Summary.GroupCode='" & SqlLiteral(gCompanyCode) & "' AND  Trx_COAMap.GroupCode='" & SqlLiteral(gCompanyCode) & "' AND" & _
-                        " Trx_COA_Summary.EntityCode='" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' AND" & _
-                        " Trx_COAMap.EntityCode = '" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "'" & _
-                        " GROUP BY Trx_COAMap.AccSource HAVING (ISNULL(SUM(Trx_COA_Summary.Debit),0)=0 AND ISNULL(SUM(Trx_COA_Summary.Credit),0)=0 AND " & _
-                        "ISNULL(SUM(Trx_COA_Summary.ImportDebit),0)=0 AND ISNULL(SUM(Trx_COA_Summary.ImportCredit),0)=0)) AS A " & _
-                        "WHERE Trx_COAImport_TB.AccSource = A.AccSource AND Trx_COAImport_TB.GroupCode='" & SqlLiteral(gCompanyCode) & _
-                         "' AND Trx_COAImport_TB.EntityCode = '" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' "
-                        gf_ExecuteDataset(strSQL)
-                    End If
+                        End If
+                    End With
                 Else
-                    If DeleteType = "Row" Then
-                        strSQL = "DELETE FROM Trx_COAImport_TB WHERE  GroupCode='" & SqlLiteral(gCompanyCode) & "' AND EntityCode = '" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' AND AccSource='" & Replace(AccSource, "'", "''") & _
-                                "' SELECT @@ROWCOUNT AS RowAffected "
-                        dsResult = gf_ExecuteDataset(strSQL)
-                        With dsResult.Tables(0)
-                            If .Rows.Count > 0 Then
-                                If .Rows(0)!RowAffected > 0 Then
-                                    gf_DeleteCheck = False
-                                    Exit Function
-                                End If
-                            End If
-                        End With
-                    Else
-                        strSQL = "DELETE  FROM Trx_COAImport_TB WHERE  GroupCode='" & SqlLiteral(gCompanyCode) & "' AND EntityCode = '" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' "
-                        gf_ExecuteDataset(strSQL)
-                    End If
+                    strSQL = "DELETE Trx_COAImport_TB FROM (SELECT Trx_COAMap.AccSource " & _
+                    " FROM Trx_COA_Summary WITH (NOLOCk) INNER JOIN Trx_COAMap WITH (NOLOCK) ON Trx_COA_Summary.Fin_COA_Code = Trx_COAMap.Fin_COA_Code " & _
+                    " Where Trx_COA_Summary.GroupCode='" & SqlLiteral(gCompanyCode) & "' AND  Trx_COAMap.GroupCode='" & SqlLiteral(gCompanyCode) & "' AND" & _
+                    " Trx_COA_Summary.EntityCode='" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' AND" & _
+                    " Trx_COAMap.EntityCode = '" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "'" & _
+                    " GROUP BY Trx_COAMap.AccSource HAVING (ISNULL(SUM(Trx_COA_Summary.Debit),0)=0 AND ISNULL(SUM(Trx_COA_Summary.Credit),0)=0 AND " & _
+                    "ISNULL(SUM(Trx_COA_Summary.ImportDebit),0)=0 AND ISNULL(SUM(Trx_COA_Summary.ImportCredit),0)=0)) AS A " & _
+                    "WHERE Trx_COAImport_TB.AccSource = A.AccSource AND Trx_COAImport_TB.GroupCode='" & SqlLiteral(gCompanyCode) & _
+                     "' AND Trx_COAImport_TB.EntityCode = '" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' "
+                    gf_ExecuteDataset(strSQL)
                 End If
-            End With
-            Return True
-
-        Catch ex As Exception
-            Throw
-        End Try
+            Else
+                If DeleteType = "Row" Then
+                    strSQL = "DELETE FROM Trx_COAImport_TB WHERE  GroupCode='" & SqlLiteral(gCompanyCode) & "' AND EntityCode = '" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' AND AccSource='" & Replace(AccSource, "'", "''") & _
+                            "' SELECT @@ROWCOUNT AS RowAffected "
+                    dsResult = gf_ExecuteDataset(strSQL)
+                    With dsResult.Tables(0)
+                        If .Rows.Count > 0 Then
+                            If .Rows(0)!RowAffected > 0 Then
+                                gf_DeleteCheck = False
+                                Exit Function
+                            End If
+                        End If
+                    End With
+                Else
+                    strSQL = "DELETE  FROM Trx_COAImport_TB WHERE  GroupCode='" & SqlLiteral(gCompanyCode) & "' AND EntityCode = '" & SqlLiteral(cboEntity.Text("Fin_Entity_Main_Code")) & "' "
+                    gf_ExecuteDataset(strSQL)
+                End If
+            End If
+        End With
+        Return True
     End Function
 End Class
