@@ -466,13 +466,8 @@ Public Class clsReportsCOAErrorMapping
             Dim objWorkBook As Microsoft.Office.Interop.Excel.Workbook
             Try
                 objWorkBook = ObjExcel.Workbooks.Open(sLocation & "\" & sFileName & ".xls")
-            Catch
-                clsExtended.gf_KillExcelProcess(ObjExcel, objWorkBook)
-                Throw
-            End Try
-            ObjExcel.Visible = False
+                ObjExcel.Visible = False
 
-            Try
                 For Each objsheet In objWorkBook.Worksheets
                     objsheet.Activate()
                     ObjExcel.ActiveWindow.DisplayGridlines = True
