@@ -203,7 +203,6 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                                         Dim dblCurrPLBalance As Double
                                         Dim intCounterInnerLoopPL As Integer
                                         Dim intCounterInnerLoop2PL As Integer
-                                        Dim intCounterInnerLoop3 As Integer
 
                                         dblCurrPLBalance = 0
                                         ' This is the net of every PL line after the cut-off,
@@ -233,20 +232,13 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                                                 If .Rows.Item(intCounterInnerLoop2PL).Cells("Type").Value = "PL" Then
                                                     If .Rows.Item(intCounterInnerLoop2PL).Cells("Fin_COA_Code").Tag <> CurrentPLPreAcq Then
 
-                                                        For intCounterInnerLoop3 = 0 To .Rows.Count - 1
-                                                            'Calculate New Amount Based on Journal Grouping Criteria
-                                                            If clsExtended.IsDBStrNull(.Rows.Item(intCounterInnerLoop3).Cells("Fin_COA_Code").Tag) > "" And clsExtended.IsDBStrNull(.Rows.Item(intCounterInnerLoop3).Cells("JournalNo").Tag) > "" Then
-                                                                If intCounterInnerLoop3 = intCounterInnerLoop2PL Then
-                                                                    If CDate(.Rows.Item(intCounterInnerLoop3).Cells("JournalDate").Value) > CDate(strPrevYearEndDate) Then
-                                                                        dblTotalDebit = 0.0
-                                                                        dblTotalDebit += clsExtended.IsDBNumberNull(.Rows.Item(intCounterInnerLoop3).Cells("Debit").Value) - clsExtended.IsDBNumberNull(.Rows.Item(intCounterInnerLoop3).Cells("Credit").Value)
-                                                                        dblTotalDebit *= -1
-                                                                        gf_generateReversalReportData(dblTotalDebit, dgTB, intCounterInnerLoop3, dtblReversalMI, gDispRealised)
+                                                        If CDate(.Rows.Item(intCounterInnerLoop2PL).Cells("JournalDate").Value) > CDate(strPrevYearEndDate) Then
+                                                            dblTotalDebit = 0.0
+                                                            dblTotalDebit += clsExtended.IsDBNumberNull(.Rows.Item(intCounterInnerLoop2PL).Cells("Debit").Value) - clsExtended.IsDBNumberNull(.Rows.Item(intCounterInnerLoop2PL).Cells("Credit").Value)
+                                                            dblTotalDebit *= -1
+                                                            gf_generateReversalReportData(dblTotalDebit, dgTB, intCounterInnerLoop2PL, dtblReversalMI, gDispRealised)
 
-                                                                    End If
-                                                                End If
-                                                            End If
-                                                        Next
+                                                        End If
                                                     End If
                                                 End If
                                             End If

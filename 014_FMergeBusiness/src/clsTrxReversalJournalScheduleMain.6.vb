@@ -20,7 +20,6 @@ Partial Public Class clsTrxReversalJournalScheduleMain
         Try
             Dim iIndex As Integer
             Dim iIndex1 As Integer
-            Dim iIndex2 As Integer
             Dim Sql As String
             Dim dsTemp As DataSet
             Dim dr As DataRow()
@@ -230,20 +229,13 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                                                         If .Rows(iIndex1).Cells("Fin_COA_Code").Tag <> CurrentPLPreAcq Then
                                                             If .Rows(iIndex1).Cells("Fin_COA_Code").Tag = .Rows(iIndex).Cells("Fin_COA_Code").Tag Then
                                                                 'Add Adjustment Value for the PreAcq
-                                                                For iIndex2 = 0 To .Rows.Count - 1 Step 1
-                                                                    If clsExtended.IsDBStrNull(.Rows(iIndex2).Cells("Fin_COA_Code").Tag) > "" _
-                                                                        And clsExtended.IsDBStrNull(.Rows(iIndex2).Cells("JournalNo").Tag) > "" Then
-                                                                        If iIndex2 = iIndex1 Then
-                                                                            If CDate(.Rows(iIndex2).Cells("JournalDate").Value) > strMinDateInFin_Period Then
-                                                                                Dim dbTarget As Double = 0
-                                                                                dbTarget += clsExtended.IsDBNumberNull(.Rows(iIndex2).Cells("Debit").Value) - clsExtended.IsDBNumberNull(.Rows(iIndex2).Cells("Credit").Value)
-                                                                                dbTarget = dbTarget * -1
-                                                                                gf_generateReversalAssoDeemedReportData(dbTarget, dgTB, iIndex2, .Rows(iIndex).Cells("Fin_COA_Code").Tag)
+                                                                If CDate(.Rows(iIndex1).Cells("JournalDate").Value) > strMinDateInFin_Period Then
+                                                                    Dim dbTarget As Double = 0
+                                                                    dbTarget += clsExtended.IsDBNumberNull(.Rows(iIndex1).Cells("Debit").Value) - clsExtended.IsDBNumberNull(.Rows(iIndex1).Cells("Credit").Value)
+                                                                    dbTarget = dbTarget * -1
+                                                                    gf_generateReversalAssoDeemedReportData(dbTarget, dgTB, iIndex1, .Rows(iIndex).Cells("Fin_COA_Code").Tag)
 
-                                                                            End If
-                                                                        End If
-                                                                    End If
-                                                                Next
+                                                                End If
                                                             End If
                                                         End If
                                                     End If
@@ -383,25 +375,18 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                                             If clsExtended.IsDBStrNull(.Rows(iIndex1).Cells("Fin_COA_Code").Tag) > "" _
                                                     And clsExtended.IsDBStrNull(.Rows(iIndex1).Cells("JournalNo").Tag) > "" Then
                                                 If .Rows(iIndex1).Cells("Type").Value = "PL" Then
-                                                    For iIndex2 = 0 To .Rows.Count - 1 Step 1
-                                                        If clsExtended.IsDBStrNull(.Rows(iIndex2).Cells("Fin_COA_Code").Tag) > "" _
-                                                                And clsExtended.IsDBStrNull(.Rows(iIndex2).Cells("JournalNo").Tag) > "" Then
-                                                            If iIndex2 = iIndex1 Then
-                                                                If CDate(.Rows(iIndex2).Cells("JournalDate").Value) <= strMinDateInFin_Period Then
+                                                    If CDate(.Rows(iIndex1).Cells("JournalDate").Value) <= strMinDateInFin_Period Then
 
-                                                                    Dim dbTarget As Double = 0
-                                                                    dbTarget += clsExtended.IsDBNumberNull(.Rows(iIndex2).Cells("Debit").Value) - clsExtended.IsDBNumberNull(.Rows(iIndex2).Cells("Credit").Value)
-                                                                    dbTarget = dbTarget * -1
+                                                        Dim dbTarget As Double = 0
+                                                        dbTarget += clsExtended.IsDBNumberNull(.Rows(iIndex1).Cells("Debit").Value) - clsExtended.IsDBNumberNull(.Rows(iIndex1).Cells("Credit").Value)
+                                                        dbTarget = dbTarget * -1
 
-                                                                    ' Prior-period PL lines are reported against
-                                                                    ' gRetainedEarning, not against their own account,
-                                                                    ' which matches where their amount was totalled.
-                                                                    gf_generateReversalAssoDeemedReportData(dbTarget, dgTB, iIndex2, gRetainedEarning)
+                                                        ' Prior-period PL lines are reported against
+                                                        ' gRetainedEarning, not against their own account,
+                                                        ' which matches where their amount was totalled.
+                                                        gf_generateReversalAssoDeemedReportData(dbTarget, dgTB, iIndex1, gRetainedEarning)
 
-                                                                End If
-                                                            End If
-                                                        End If
-                                                    Next
+                                                    End If
                                                 End If
                                             End If
                                         Next
@@ -413,22 +398,14 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                                                 If .Rows(iIndex1).Cells("COA_LevelOne_Code").Value = "51" Then
                                                     If .Rows(iIndex1).Cells("Fin_COA_Code").Tag <> gRetainedEarning Then
                                                         'Looking For Entries with Current Account Code and Add the value into Retain Earning
-                                                        For iIndex2 = 0 To .Rows.Count - 1 Step 1
-                                                            If clsExtended.IsDBStrNull(.Rows(iIndex2).Cells("Fin_COA_Code").Tag) > "" _
-                                                                        And clsExtended.IsDBStrNull(.Rows(iIndex2).Cells("JournalNo").Tag) > "" Then
-                                                                If iIndex2 = iIndex1 Then
+                                                        If CDate(.Rows(iIndex1).Cells("JournalDate").Value) <= strMinDateInFin_Period Then
 
-                                                                    If CDate(.Rows(iIndex2).Cells("JournalDate").Value) <= strMinDateInFin_Period Then
+                                                            Dim dbTarget As Double = 0
+                                                            dbTarget += clsExtended.IsDBNumberNull(.Rows(iIndex1).Cells("Debit").Value) - clsExtended.IsDBNumberNull(.Rows(iIndex1).Cells("Credit").Value)
+                                                            dbTarget = dbTarget * -1
 
-                                                                        Dim dbTarget As Double = 0
-                                                                        dbTarget += clsExtended.IsDBNumberNull(.Rows(iIndex2).Cells("Debit").Value) - clsExtended.IsDBNumberNull(.Rows(iIndex2).Cells("Credit").Value)
-                                                                        dbTarget = dbTarget * -1
-
-                                                                        gf_generateReversalAssoDeemedReportData(dbTarget, dgTB, iIndex2, gRetainedEarning)
-                                                                    End If
-                                                                End If
-                                                            End If
-                                                        Next
+                                                            gf_generateReversalAssoDeemedReportData(dbTarget, dgTB, iIndex1, gRetainedEarning)
+                                                        End If
                                                     End If
                                                 End If
                                             End If
