@@ -149,14 +149,12 @@ Partial Public Class clsTrxGoodwillScheduleMain
                         For i = 0 To .Rows.Count - 1
                             If CStr(.Rows(i).Cells(0).Value) > "" Then
                                 If Not .Rows(i).Cells(6).Value Is Nothing And Not IsDBNull(.Rows(i).Cells(6).Value) Then
-                                    If CStr(.Rows(i).Cells(0).Value) > "" Then
-                                        dblAmount = dblAmount + clsExtended.IsDBNumberNull(.Rows(i).Cells(6).Value)
-                                        ' These two values are overwritten on each qualifying row,
-                                        ' so the percentage and rate come from the last such row.
-                                        ' Only column 6 is summed.
-                                        dbResult5Amount = clsExtended.IsDBNumberNull(.Rows(i).Cells(5).Value)
-                                        dbResult5Group = clsExtended.IsDBNumberNull(.Rows(i).Cells(4).Value)
-                                    End If
+                                    dblAmount = dblAmount + clsExtended.IsDBNumberNull(.Rows(i).Cells(6).Value)
+                                    ' These two values are overwritten on each qualifying row,
+                                    ' so the percentage and rate come from the last such row.
+                                    ' Only column 6 is summed.
+                                    dbResult5Amount = clsExtended.IsDBNumberNull(.Rows(i).Cells(5).Value)
+                                    dbResult5Group = clsExtended.IsDBNumberNull(.Rows(i).Cells(4).Value)
                                 End If
                             End If
                         Next
