@@ -49,10 +49,10 @@ Partial Public Class clsTrxInterco
                     For iCtr As Integer = .RowCount - 1 To 0 Step -1
                         If IsDBStrNull(.Rows(iCtr).Cells(0).Tag) <> "" Then
                             Dim sVal1 As String() = Split(Trim(IsDBStrNull(.Rows(iCtr).Cells(0).Tag)), "|")
-                            If sVal1.Length > 0 Then
+                            If sVal1.Length > 1 Then
                                 ' The tag is "entity|reference", and only the single tag cell is
                                 ' compared here.
-                                If sVal1.Length > 1 AndAlso sVal1(0) = sEntity AndAlso sVal1(1) = sEntityReference Then
+                                If sVal1(0) = sEntity AndAlso sVal1(1) = sEntityReference Then
                                     dgdataGridView.Rows.RemoveAt(iCtr)
                                 End If
                             End If
