@@ -9,9 +9,8 @@ Public Class BusinessRulesTests
         Return sFolder
     End Function
 
-    <Fact>
-    Public Sub StandaloneSettingsFileGivesLocalDatabaseConnection()
-        Dim sFolder As String = NewFolder()
+    ''' <summary>Writes the settings file of a standalone (not network) install.</summary>
+    Private Shared Sub WriteStandaloneSettings(ByVal sFile As String)
         Dim ds As New DataSet
         Dim dt As DataTable = ds.Tables.Add("M_FinmergeServer")
         dt.Columns.Add("IsNetwork", GetType(Boolean))
@@ -19,7 +18,13 @@ Public Class BusinessRulesTests
         dt.Columns.Add("UserId")
         dt.Columns.Add("UserPassword")
         dt.Rows.Add(False, "", "", "")
-        ds.WriteXml(Path.Combine(sFolder, "FMerge_Info.lic"), XmlWriteMode.WriteSchema)
+        ds.WriteXml(sFile, XmlWriteMode.WriteSchema)
+    End Sub
+
+    <Fact>
+    Public Sub StandaloneSettingsFileGivesLocalDatabaseConnection()
+        Dim sFolder As String = NewFolder()
+        WriteStandaloneSettings(Path.Combine(sFolder, "FMerge_Info.lic"))
         clsData.sSQLIntanceName = "SQLEXPRESS"
 
         Assert.True(clsConnection.gf_LoadLocalConnection(sFolder))
@@ -37,14 +42,7 @@ Public Class BusinessRulesTests
             Assert.False(clsConnection.gf_LoadLocalConnection(sFolder))
         End Using
 
-        Dim ds As New DataSet
-        Dim dt As DataTable = ds.Tables.Add("M_FinmergeServer")
-        dt.Columns.Add("IsNetwork", GetType(Boolean))
-        dt.Columns.Add("ServerName")
-        dt.Columns.Add("UserId")
-        dt.Columns.Add("UserPassword")
-        dt.Rows.Add(False, "", "", "")
-        ds.WriteXml(sFile, XmlWriteMode.WriteSchema)
+        WriteStandaloneSettings(sFile)
         Assert.True(clsConnection.gf_LoadLocalConnection(sFolder))
     End Sub
 
