@@ -56,7 +56,7 @@ Public Class clsWProcessAssociate
                 ' Column Tag holds the field name the grid binds to. Columns 1 and 2 share
                 ' Fin_COA_Code so code and description resolve from one lookup.
                 .Columns(0).Tag = "Trx_Date"
-                .Columns(0).Width = Len(.Columns(0).HeaderText)
+                .Columns(0).Width = Len(.Columns(0).HeaderText) * 25
 
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Account Code"
@@ -1181,7 +1181,8 @@ Public Class clsWProcessAssociate
             Return gf_Validate
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_Validate = False
             Exit Function
         End Try
     End Function
