@@ -45,6 +45,7 @@ Public Class clsWProcessAssociateDisposal
 
         ' The same transaction year type chooses the check made in gf_ChecDispCorrectPeriod.
         lblPeriod.Text = pgTransactionYearType
+        Return True
 
     End Function
     Public Function gf_GenerateJournal(ByVal cboEntity As DrateTix.FMerge_LookUp, _
@@ -174,7 +175,7 @@ Public Class clsWProcessAssociateDisposal
                             dteExisted = CDate(.Rows(0)(0))
                             ' A differing date blocks the import. The same date is let through so
                             ' the earlier import can be overwritten.
-                            If dteExisted <> dtDate.Value Then
+                            If dteExisted <> dtDate.Value.Date Then
                                 Dim strError As String = "Disposal TB has been imported on " & _
                                                      Format(dteExisted, "dd MMM yyyy") & _
                                                                  ", you may choose the same disposal date to overwrite the imported disposal TB, or you may delete the imported disposal TB and reimport disposal TB on another disposal date."
@@ -542,7 +543,11 @@ Public Class clsWProcessAssociateDisposal
                             Exit Function
                         End If
 
-                        gf_ClearDuplicateAssociateTB(cboEntity.Text("Fin_Entity_Main_Code"), dtDate)
+                        If Not gf_ClearDuplicateAssociateTB(cboEntity.Text("Fin_Entity_Main_Code"), dtDate) Then
+                            gf_RollbackTrans()
+                            gf_DeleteSelectedPreAcq = False
+                            Exit Function
+                        End If
 
 
                     Else
