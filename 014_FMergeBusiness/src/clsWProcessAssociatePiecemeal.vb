@@ -66,7 +66,7 @@ Public Class clsWProcessAssociatePiecemeal
                 ' Tag names the key field the column's lookup works on. Account Code and
                 ' Description both use Fin_COA_Code, so either lookup returns the same account.
                 .Columns(0).Tag = "Trx_Date"
-                .Columns(0).Width = Len(.Columns(0).HeaderText)
+                .Columns(0).Width = Len(.Columns(0).HeaderText) * 25
                 ':::::Account Code:::::
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Account Code"
@@ -775,6 +775,7 @@ Public Class clsWProcessAssociatePiecemeal
 
             Return gf_Validate
         Catch ex As Exception
+            gf_Validate = False
             gclsError.gf_ErrorHandler(ex, False)
         End Try
 
