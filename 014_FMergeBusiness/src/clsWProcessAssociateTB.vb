@@ -141,7 +141,7 @@ Public Class clsWProcessAssociateTB
                     End If
 
                     ' The rate must be numeric and above zero.
-                    If CDbl(txtCurRate.Text) <= 0 Then
+                    If Not IsNumeric(txtCurRate.Text) OrElse CDbl(txtCurRate.Text) <= 0 Then
                         ErrorProvider.SetError(txtCurRate, clsError.resourcesError.GetString("InvalidForex"))
                         gf_Validate = False
                     End If
@@ -706,8 +706,12 @@ Public Class clsWProcessAssociateTB
                                     Exit Function
                                 End If
 
-                                gf_ClearDuplicateTB(sEntityCode, dtDate, sEntityHistoryCode, _
-                                                    .Rows(i).Cells("AssociateType").Value)
+                                If Not gf_ClearDuplicateTB(sEntityCode, dtDate, sEntityHistoryCode, _
+                                                    .Rows(i).Cells("AssociateType").Value) Then
+                                    clsConnection.gf_RollbackTrans()
+                                    gf_DeleteSelectedPreAcq = False
+                                    Exit Function
+                                End If
                             Else
                                 dgvPreAcqList.Rows(i).Cells("Select").ErrorText = sErrorText
                                 gf_DeleteSelectedPreAcq = False
@@ -781,7 +785,11 @@ Public Class clsWProcessAssociateTB
                                     Exit Function
                                 End If
 
-                                gf_ClearDuplicateTB(sEntityCode, dtDate, sEntityHistoryCode, .Rows(i).Cells("AssociateType").Value)
+                                If Not gf_ClearDuplicateTB(sEntityCode, dtDate, sEntityHistoryCode, .Rows(i).Cells("AssociateType").Value) Then
+                                    clsConnection.gf_RollbackTrans()
+                                    gf_DeleteSelectedMonthlyTB = False
+                                    Exit Function
+                                End If
                             Else
                                 dgvPreAcqList.Rows(i).Cells("Select").ErrorText = sErrorText
                                 gf_DeleteSelectedMonthlyTB = False
