@@ -318,6 +318,7 @@ Public Class clsWProcessCOA
                                     clsExtended.gf_KillExcelProcess(oExcel, oBook)
                                     clsExtended.gf_KillExcelProcess(oExcel2, oBook2)
                                     gf_UpdateMapSegmentationNew = False
+                                    gclsError.gf_ErrorHandler(ex)
                                 End Try
                             End If
                         End With
@@ -325,6 +326,7 @@ Public Class clsWProcessCOA
                 End With
             Catch ex As Exception
                 gf_UpdateMapSegmentationNew = False
+                gclsError.gf_ErrorHandler(ex)
             End Try
         Catch ex As Exception
             gf_UpdateMapSegmentationNew = False
@@ -740,24 +742,29 @@ Public Class clsWProcessCOA
                 Dim oSheet As New Microsoft.Office.Interop.Excel.Worksheet
                 Dim strPath As String
 
-                oBook = oExcel.Workbooks.Open(strLocation & "\" & sImportBatchMapingSegment & ".xls")
+                Try
+                    oBook = oExcel.Workbooks.Open(strLocation & "\" & sImportBatchMapingSegment & ".xls")
 
-                oSheet = oBook.Sheets("COA")
-                oSheet.Range("E1", "E1").EntireColumn.Delete()
+                    oSheet = oBook.Sheets("COA")
+                    oSheet.Range("E1", "E1").EntireColumn.Delete()
 
-                oSheet = oBook.Sheets("COA")
-                oSheet.Select()
+                    oSheet = oBook.Sheets("COA")
+                    oSheet.Select()
 
-                oExcel.DisplayAlerts = False
-                strPath = oBook.Path
+                    oExcel.DisplayAlerts = False
+                    strPath = oBook.Path
 
-                If strPath.Contains("http") = False Then
-                    oBook.SaveAs(strLocation & "\" & sImportBatchMapingSegment & ".xls", True)
-                Else
-                    oBook.Save()
-                End If
+                    If strPath.Contains("http") = False Then
+                        oBook.SaveAs(strLocation & "\" & sImportBatchMapingSegment & ".xls", True)
+                    Else
+                        oBook.Save()
+                    End If
 
-                clsExtended.gf_KillExcelProcess(oExcel, oBook)
+                    clsExtended.gf_KillExcelProcess(oExcel, oBook)
+                Catch ex As Exception
+                    clsExtended.gf_KillExcelProcess(oExcel, oBook)
+                    Throw
+                End Try
 
             End If
 
@@ -771,6 +778,8 @@ Public Class clsWProcessCOA
                     msg = "The process cannot access to the Excel file because it is already open"
                 End If
                 gclsError.gf_ErrorHandler(msg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
+            Else
+                gclsError.gf_ErrorHandler(ex)
             End If
             gf_LoadReport = False
 
@@ -880,7 +889,8 @@ Public Class clsWProcessCOA
                 End If
             End If
         Catch ex As Exception
-
+            gf_Validate = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
