@@ -619,8 +619,8 @@ Public Class clsWProcessDisposalTB
         Dim ds4 As DataSet
         Dim dtWorkTable As DataTable
         Try
-            ' Starts as True, and only a missing exchange reserve mapping turns it False. An
-            ' exception is swallowed and leaves it True, with no message.
+            ' Starts as True, and a missing exchange reserve mapping or an exception turns it
+            ' False.
             gf_TBValidation = True
             dtWorkTable = New DataTable("ErrorList")
 
@@ -658,6 +658,8 @@ Public Class clsWProcessDisposalTB
             dgvErrorlist.Refresh()
             Return gf_TBValidation
         Catch ex As Exception
+            gf_TBValidation = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -898,16 +900,22 @@ Public Class clsWProcessDisposalTB
                         sPeriodCode = gf_Period(dtDate.Value)
 
                         'Check If TB imported for prior current period
-                        Call gf_ClearDuplicateTB(sEntityCode, dtDate, sPeriodCode, PreAcqType, IsDBNumberNull(dgvPreAcqList.Rows(intCount).Cells("Fin_JournalCode").Value))
+                        If gf_ClearDuplicateTB(sEntityCode, dtDate, sPeriodCode, PreAcqType, IsDBNumberNull(dgvPreAcqList.Rows(intCount).Cells("Fin_JournalCode").Value)) = False Then
+                            gf_RollbackTrans()
+                            gf_DeleteSelectedPreAcq = False
+                            Exit Function
+                        End If
                         ' For new disposals, the period's movement summary is then removed and
                         ' yearly balances are recalculated, after the import rows are gone.
                         If PreAcqType = "NewDisposal" Then
                             If gf_ClearDuplicateCOASummary(sEntityCode, sPeriodCode) = False Then
+                                gf_RollbackTrans()
                                 gf_DeleteSelectedPreAcq = False
                                 gclsError.gf_ErrorHandler("Deletion of records fail", MessageBoxButtons.OK, MessageBoxIcon.Warning, True)
                                 Exit Function
                             End If
                             If pclsWProcessOBTB.gf_CalculateYearly(0, sEntityCode, sPeriodCode, 0) = False Then
+                                gf_RollbackTrans()
                                 gf_DeleteSelectedPreAcq = False
                                 gclsError.gf_ErrorHandler("Deletion of records fail", MessageBoxButtons.OK, MessageBoxIcon.Warning, True)
                                 Exit Function
@@ -1324,6 +1332,7 @@ Public Class clsWProcessDisposalTB
                 .OrderBy = "ORDER BY Description"
                 .ReturnValue = "Description"
             End With
+            gf_DisposalTBInitialize = True
 
         Catch ex As Exception
             gf_DisposalTBInitialize = False
