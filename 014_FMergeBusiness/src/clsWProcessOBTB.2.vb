@@ -217,6 +217,7 @@ Partial Public Class clsWProcessOBTB
 
             Exit Function
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             gf_CheckAcqCorrectPeriod = False
         End Try
 
