@@ -176,6 +176,7 @@ Partial Public Class clsWProcessOBTB
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
+                            If IsDBNull(.Rows(0).Item("MaxFinPeriodCode")) Then Exit Function
                             ' For a pre-acquisition import, data in the next period or any later
                             ' period counts (>=). Otherwise only the next period itself is checked
                             ' (=).
