@@ -12,6 +12,8 @@ Partial Public Class clsWProcessOBTB
          Dim p_Fin_Period_Code As SqlClient.SqlParameter
          Dim ds As DataSet
 
+         gf_UpdateSegment = True
+
          ' Segment balances are updated only when segment rows have been loaded, and with a
          ' sub-group code of 0.
          If dtTBSegment Is Nothing Then Exit Function
@@ -31,6 +33,8 @@ Partial Public Class clsWProcessOBTB
             ds = clsConnection.gf_ExecuteStoredProcedureDataSet(True, CommandType.StoredProcedure, sQuery, p_GroupCode, p_SubGroupCode, p_EntityCode, p_Fin_Period_Code)
          End If
       Catch ex As Exception
+         gf_UpdateSegment = False
+         gclsError.gf_ErrorHandler(ex, True)
       End Try
    End Function
 
@@ -56,8 +60,12 @@ Partial Public Class clsWProcessOBTB
                ' expected to leave the XML.
                sXMLLocation = txtLocation.Text.Remove(txtLocation.Text.Length - 3)
                fstXML = New FileStream(sXMLLocation, FileMode.Open)
-               ds.ReadXml(fstXML)
-               fstXML.Close()
+               Try
+                  ds.ReadXml(fstXML)
+               Finally
+                  fstXML.Close()
+                  File.Delete(sXMLLocation)
+               End Try
 
                With ds
                   If .Tables.Count > 0 Then
@@ -69,7 +77,6 @@ Partial Public Class clsWProcessOBTB
                      gf_ValidatedSegmentYTD = False
                   End If
                End With
-               File.Delete(sXMLLocation)
             End If
          End With
       Catch ex As Exception
@@ -123,9 +130,10 @@ Partial Public Class clsWProcessOBTB
                      For intCtr = 0 To .Rows.Count - 1
                         With .Rows(intCtr)
                            ' The rate is written back as formatted text, so the grid shows
-                           ' FinmergeExRateDecimalFormat digits. A null rate throws here, and the
-                           ' grid is then never bound.
-                           .Item("Forex_ImportRate") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CDbl(.Item("Forex_ImportRate")), FinmergeExRateDecimalFormat))
+                           ' FinmergeExRateDecimalFormat digits. A null rate is left as it is.
+                           If Not IsDBNull(.Item("Forex_ImportRate")) Then
+                              .Item("Forex_ImportRate") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CDbl(.Item("Forex_ImportRate")), FinmergeExRateDecimalFormat))
+                           End If
                         End With
                      Next
                   End If
