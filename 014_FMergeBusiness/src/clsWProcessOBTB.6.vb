@@ -152,6 +152,7 @@ Partial Public Class clsWProcessOBTB
                         If .Rows.Count > 0 Then
                             For iECounter = 0 To .Rows.Count - 1
                                 iLocation = 0
+                                iCodeLocation = 0
                                 dbTotalDebit = 0
                                 dbTotalCredit = 0
                                 ' Stored amounts are rounded to 2 decimals so that float noise
@@ -316,9 +317,10 @@ Partial Public Class clsWProcessOBTB
             End With
 
         Catch ex As Exception
-            ' After an exception the count reached so far is returned. A failure before any mark
-            ' returns 0, the same as a pass with no errors.
+            ' After an exception one more error is added to the count reached so far, so a
+            ' failure is never returned as 0, the value that means a pass with no errors.
             Call gclsError.gf_ErrorHandler(ex, True)
+            iError = iError + 1
         End Try
         Return iError
 
