@@ -294,8 +294,7 @@ Partial Public Class clsWProcessOBTB
             label19.Text = "Please assign chart of account mapping for the following item"
             intErrorCount = 0
             dsMap = New DataSet
-            ' If the mapping query fails, dsMap stays the empty DataSet created above, so every
-            ' code is reported as unmapped.
+            ' If the mapping query fails, the error is reported and the validation returns False.
             Call gf_RetrieveTBValidation(dsMap, sEntityCode)
             With lExcelDataset.Tables(0)
                 If .Rows.Count > 0 Then
@@ -328,7 +327,7 @@ Partial Public Class clsWProcessOBTB
         End Try
     End Function
     ''' <summary>
-    ''' Exceptions are swallowed here, so callers see a failure only through dsMap having no tables.
+    ''' Exceptions are reported and passed on to the caller.
     ''' </summary>
     Private Sub gf_RetrieveTBValidation(ByRef dsMap As DataSet, ByRef sEntityCode As String)
         Dim sSQL As String
@@ -336,7 +335,8 @@ Partial Public Class clsWProcessOBTB
             sSQL = "SELECT * FROM Trx_COAMap WITH (NOLOCK) WHERE GroupCode = '" & Replace(gCompanyCode, "'", "''") & "' AND EntityCode = '" & Replace(sEntityCode, "'", "''") & "'"
             dsMap = clsConnection.gf_ExecuteDataset(sSQL)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            Throw
         End Try
     End Sub
     ''' <summary>
