@@ -404,7 +404,7 @@ Partial Public Class clsWProcessOBTB
                         gf_DeleteSelectedPreAcq = False
                     End If
                 End If
-                ProgressBarCOA.Increment(I)
+                ProgressBarCOA.Increment(1)
             Next I
             gf_CommitTrans()
         Catch ex As Exception
