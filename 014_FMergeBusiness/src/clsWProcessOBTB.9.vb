@@ -372,8 +372,8 @@ Partial Public Class clsWProcessOBTB
             dgvImportedPreAcq.AllowUserToAddRows = True
             gf_WizardAcqInitialize = True
         Catch ex As Exception
-            ' Here the exception is not passed to the error handler, so a failure only shows as a
-            ' False result.
+            ' The exception is passed to the error handler and the result is False.
+            gclsError.gf_ErrorHandler(ex, True)
             gf_WizardAcqInitialize = False
         End Try
 
