@@ -238,7 +238,7 @@ Partial Public Class clsWProcessOBTB
                     End If
 
                     ' The rate must be greater than zero, so zero and negative rates are rejected.
-                    If Not txtCurRate.Text > 0 Then
+                    If Not IsNumeric(txtCurRate.Text) OrElse Not CDbl(txtCurRate.Text) > 0 Then
                         ErrorProvider.SetError(txtCurRate, clsError.resourcesError.GetString("InvalidForex"))
                         gf_Validate = False
                     End If
@@ -484,7 +484,7 @@ Partial Public Class clsWProcessOBTB
                     strSql = "SELECT * FROM Trx_PreAcq_TBImport WITH (NOLOCK) WHERE GroupCode='" & Replace(gCompanyCode, "'", "''") & "' AND " _
                     & "       ISNULL(EntityCode,0)=ISNULL('" & Replace(cboEntity.Text("Fin_Entity_Main_Code"), "'", "''") & "',0) AND" _
                     & " ISNULL(SubGroupCode,0)=0 AND " _
-                    & "       CONVERT(char(10), Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy") & "' AND PreAcqType='NewAcq'"
+                    & "       CONVERT(char(10), Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' AND PreAcqType='NewAcq'"
 
                 Else
 
