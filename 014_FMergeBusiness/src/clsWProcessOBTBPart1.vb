@@ -219,6 +219,7 @@ Partial Public Class clsWProcessOBTB
                 .OrderBy = "ORDER BY Description"
                 .ReturnValue = "Description"
             End With
+            gf_AssociateAcqDispInitialize = True
 
         Catch Excep As Exception
             gf_AssociateAcqDispInitialize = False
@@ -294,6 +295,7 @@ Partial Public Class clsWProcessOBTB
                 End If
             End With
         Catch Excep As Exception
+            gclsError.gf_ErrorHandler(Excep, True)
         End Try
     End Sub
     Public Function gf_GotAcqTB(ByRef sEntityCode As String, ByRef sPeriodCode As String) As Boolean
@@ -316,6 +318,7 @@ Partial Public Class clsWProcessOBTB
 
         Catch Excep As Exception
             gf_GotAcqTB = False
+            gclsError.gf_ErrorHandler(Excep, True)
         End Try
     End Function
 
