@@ -43,7 +43,7 @@ Public Class clsWProcessOtherInvestment
                 ' Each width is taken from the header length of another column, often an
                 ' earlier one, so renaming a header changes other widths. For example, column
                 ' 1 is Len("Date") * 60 = 240 and column 2 is Len("Account Code") * 25 = 300.
-                .Columns(0).Width = Len(.Columns(0).HeaderText)
+                .Columns(0).Width = Len(.Columns(0).HeaderText) * 60
 
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Account Code"
