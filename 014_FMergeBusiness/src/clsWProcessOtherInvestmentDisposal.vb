@@ -97,6 +97,7 @@ Public Class clsWProcessOtherInvestmentDisposal
 
             End With
         End If
+        gf_IntializeForm = True
     End Function
 
     Public Function gf_ShareHolderPercentage(ByRef cbInvesting As Integer, ByVal cboEntity As Integer, ByRef intPeriod As Integer) As Double
@@ -127,6 +128,7 @@ Public Class clsWProcessOtherInvestmentDisposal
 
         Catch ex As Exception
             gf_ShareHolderPercentage = 0
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -373,6 +375,7 @@ Public Class clsWProcessOtherInvestmentDisposal
                 .Columns(8).Name = "COA_LevelOne_Code"
 
             End With
+            gf_WizardAcqInitialize = True
 
         Catch ex As Exception
             gf_WizardAcqInitialize = False
@@ -649,7 +652,11 @@ Public Class clsWProcessOtherInvestmentDisposal
 
                     dtmDate.Value = CDate(dgvList.Rows(i).Cells("Trx_Date").Value)
                     'delete Acq Import data
-                    gf_ClearDuplicateAssociateTB(cboEntity, dtmDate)
+                    If gf_ClearDuplicateAssociateTB(cboEntity, dtmDate) = False Then
+                        gf_RollbackTrans()
+                        gf_DeleteSelectedPreAcq = False
+                        Exit Function
+                    End If
                 End If
                 ProgressBarCOA.Increment(1)
 

@@ -170,9 +170,12 @@ Public Class W_ProcessOtherInvestmentDisposal
         ProgressBarCOA.Maximum = 3
         ProgressBarCOA.Visible = True
         If rbtnDeletePreAcq.Checked = True Then
-            pclsWProcessOtherInvestmentDisposal.gf_DeleteSelectedPreAcq(dgvList, cboEntity, ProgressBarCOA)
-            ProgressBarCOA.Value = ProgressBarCOA.Value + 1
-            WizardStep0.NextTo(WizardStep6)
+            If pclsWProcessOtherInvestmentDisposal.gf_DeleteSelectedPreAcq(dgvList, cboEntity, ProgressBarCOA) Then
+                ProgressBarCOA.Value = ProgressBarCOA.Value + 1
+                WizardStep0.NextTo(WizardStep6)
+            Else
+                WizardStep0.NextTo(WizardStep3)
+            End If
         Else
             gf_GenerateJournal()
         End If
