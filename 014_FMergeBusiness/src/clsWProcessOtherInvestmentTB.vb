@@ -104,6 +104,7 @@ Public Class clsWProcessOtherInvestmentTB
         End If
 
         dtbl = Nothing
+        gf_IntializeForm = True
     End Function
 
     Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
@@ -165,7 +166,7 @@ Public Class clsWProcessOtherInvestmentTB
                     End If
             End Select
         Catch ex As Exception
-
+            gf_Validate = False
         End Try
     End Function
 
@@ -253,9 +254,7 @@ Public Class clsWProcessOtherInvestmentTB
                             "Description='" & dtCOA.Rows(i).Item(1).ToString().Replace("'", "''") & "' "
                     ds = gf_ExecuteDataset(sSql)
 
-                    If ds.Tables(0).Rows.Count > 0 Then
-                        gf_CheckIsCOAExitsInExcel = True
-                    Else
+                    If ds.Tables(0).Rows.Count = 0 Then
                         gf_CheckIsCOAExitsInExcel = False
                         gclsError.gf_ErrorHandler("The Code is '" & dtCOA.Rows(i).Item(0) & "' and Description is '" & dtCOA.Rows(i).Item(1) & "' not found, please perform Chart of Account Mapping before proceed.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
                     End If
@@ -334,17 +333,14 @@ Public Class clsWProcessOtherInvestmentTB
                     If i = 0 Then
                         strFiscalYear = "(" & ds.Tables(0).Rows(i).Item("Fin_Year_Code")
                     Else
-                        If i = ds.Tables(0).Rows.Count - 1 Then
-                            strFiscalYear = ds.Tables(0).Rows(i).Item("Fin_Year_Code") & ","
-                        Else
-                            strFiscalYear = ds.Tables(0).Rows(i).Item("Fin_Year_Code") & ")"
-                        End If
+                        strFiscalYear = strFiscalYear & "," & ds.Tables(0).Rows(i).Item("Fin_Year_Code")
                     End If
                 Next
+                strFiscalYear = strFiscalYear & ")"
 
                 ds.Dispose()
 
-                sSql = "SELECT * FROM " & _
+                sSql = "SELECT * " & _
                         "FROM   Trx_TBImport WITH (NOLOCK)  " & _
                         "INNER JOIN M_Period WITH (NOLOCK) ON Trx_TBImport.Fin_Period_Code = M_Period.Fin_Period_Code  " & _
                         "INNER JOIN M_Year WITH (NOLOCK) ON M_Period.Fin_Year_Code = M_Year.Fin_Year_Code " & _
@@ -1657,7 +1653,11 @@ LoopInner:
 
                 If dgvPreAcqList.Rows(i).Cells("Select").Value = True Then
                     dtpPickerDate.Value = dgvPreAcqList.Rows(i).Cells("Trx_Date").Value
-                    gf_ClearDuplicateTB(cboEntity, chkImportPreAcq, dtpPickerDate, (dgvPreAcqList.Rows(i).Cells("OthType").Value), "Normal")
+                    If gf_ClearDuplicateTB(cboEntity, chkImportPreAcq, dtpPickerDate, (dgvPreAcqList.Rows(i).Cells("OthType").Value), "Normal") = False Then
+                        gf_RollbackTrans()
+                        gf_DeleteSelectedPreAcq = False
+                        Exit Function
+                    End If
                 End If
 
                 ProgressBarCOA.Increment(i)
