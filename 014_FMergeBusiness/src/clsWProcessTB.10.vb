@@ -99,11 +99,6 @@ Partial Public Class clsWProcessTB
 
             Else
 
-                ' The exported report (wb2) and the target workbook (wb) are opened in separate
-                ' Excel instances, and each is closed through its own instance.
-                Dim xlApp As New Excel.ApplicationClass
-                Dim xlApp2 As New Excel.ApplicationClass
-
                 Try
                     ' Opening the file fails if it is missing or locked by another process, so the
                     ' export stops before any work is done.
@@ -139,6 +134,11 @@ Partial Public Class clsWProcessTB
                                            clintReportName, sSelectionFormula, _
                                            strpPpreparedBy, strLocation, _
                                            strReportTile)
+
+                ' The exported report (wb2) and the target workbook (wb) are opened in separate
+                ' Excel instances, and each is closed through its own instance.
+                Dim xlApp As New Excel.ApplicationClass
+                Dim xlApp2 As New Excel.ApplicationClass
 
                 'Delete excel
                 Dim wb2 As Excel.Workbook
