@@ -20,6 +20,8 @@ Partial Public Class clsWProcessTB
     ''' </summary>
     Public Function gf_TBValideCOAMapEffectCOAMapSecond(ByRef sEntityCode As String, ByRef sLocation As String, ByRef sPeriodCode As String, _
                                                         ByRef sNewLocation As String, ByRef lDSDefaultEffectCOAMap As DataSet) As Boolean
+        Dim objApp As Excel.ApplicationClass = Nothing
+        Dim objBook As Excel.Workbook = Nothing
         Try
             gf_TBValideCOAMapEffectCOAMapSecond = True
             Dim sDatasetName As String, sReportfileName As String
@@ -69,8 +71,8 @@ Partial Public Class clsWProcessTB
             If clsExtended.CheckFolderExists(sNewLocation) Then _
                 gclsReport.gf_ExportExcel(rptMain, lDSDefaultEffectCOAMap, sReportTitle, sDatasetName, _
                 sReportfileName, sCompanyName, sYearEnd, sNewLocation, sFileName)
-            Dim objApp As New Excel.ApplicationClass
-            Dim objBook As Excel.Workbook = objApp.Workbooks.Open(sNewLocation & "\" & sFileName & ".xls")
+            objApp = New Excel.ApplicationClass
+            objBook = objApp.Workbooks.Open(sNewLocation & "\" & sFileName & ".xls")
             ' The exported sheet is found by this exact name. Renaming the report or the sheet it
             ' produces breaks this lookup.
             Dim objSheet1 As Excel.Worksheet = objBook.Sheets("Rpt_MappingError_DefaultEffect")
@@ -124,6 +126,7 @@ Partial Public Class clsWProcessTB
             objApp.DisplayAlerts = True
             clsExtended.gf_KillExcelProcess(objApp, objBook)
         Catch ex As Exception
+            If objApp IsNot Nothing Then clsExtended.gf_KillExcelProcess(objApp, objBook)
             If ex.GetType.ToString = "System.IO.IOException" Then
                 Dim strResult As String = ex.Message
                 If strResult.Contains("The process cannot access the file") And strResult.Contains("because it is being used by another process") Then
@@ -146,6 +149,8 @@ Partial Public Class clsWProcessTB
     Public Function gf_LoadEquityMovReport(ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef strLocation As String, _
                                      ByRef dgvTBForex As DrateTix.FMerge_DataGridViewEntry, _
                                      ByRef dgvTBForexImported As DrateTix.FMerge_DataGridViewEntry, ByRef sType As String) As Boolean
+        Dim objApp As Excel.ApplicationClass = Nothing
+        Dim objBook As Excel.Workbook = Nothing
         Try
             Dim dsForexGainLoss As New DataSet
             Dim iTotalArrayData As Integer
@@ -268,8 +273,8 @@ Partial Public Class clsWProcessTB
             gclsReport.gf_ExecuteExcel2ReportPara(rptMain, dsForexGainLoss, sReportTitle, _
             sDatasetName, sReportfileName, sFileName, sCompanyName, sYearEnd, strLocation)
 
-            Dim objApp As New Excel.ApplicationClass
-            Dim objBook As Excel.Workbook = objApp.Workbooks.Open(strLocation & "\" & sFileName & ".xls")
+            objApp = New Excel.ApplicationClass
+            objBook = objApp.Workbooks.Open(strLocation & "\" & sFileName & ".xls")
             ' Sheet1 and Sheet2 are the sheets the export creates for the two tables, and they are
             ' renamed here. Only the import sheet has its first row removed.
             Dim objSheet1 As Excel.Worksheet = objBook.Sheets("Sheet1")
@@ -295,6 +300,7 @@ Partial Public Class clsWProcessTB
             gclsError.gf_ErrorHandler("ExportSuccess")
             Return True
         Catch ex As Exception
+            If objApp IsNot Nothing Then clsExtended.gf_KillExcelProcess(objApp, objBook)
             gclsError.gf_ErrorHandler(ex.Message, _
                                         MessageBoxButtons.OK, _
                                         MessageBoxIcon.Exclamation, _
@@ -323,6 +329,8 @@ Partial Public Class clsWProcessTB
                         If clsExtended.IsDBNumberNull(.Rows(i).Cells(5).Value) < 0 Then
                             .Rows(i).Cells(5).ErrorText = clsError.resourcesError.GetString("PositiveAmtOnly")
                             iCount = iCount + 1
+                        Else
+                            .Rows(i).Cells(5).ErrorText = ""
                         End If
                     Next
                 End If
