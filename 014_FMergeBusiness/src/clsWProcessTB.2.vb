@@ -322,6 +322,10 @@ Partial Public Class clsWProcessTB
             prmTotalCredit.Direction = ParameterDirection.Output
             gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sSQLCmd, prmGroupCode, prmSubGroupCode, prmEntityCode, prmPeriodCode, prmCurRate, prmCurClosingRate, prmExchangeDiff _
                                       , prmFin_TBImport_Return, prmTotalDebit, prmTotalCredit)
+            txtTotalDebit.Text = FormatNumber(IsDBNumberNull(prmTotalDebit.Value), True)
+            txtTotalCredit.Text = FormatNumber(IsDBNumberNull(prmTotalCredit.Value), True)
+            txtDifferences.Text = FormatNumber(IsDBNumberNull(prmTotalDebit.Value) - IsDBNumberNull(prmTotalCredit.Value), True)
+            If IsDBNumberNull(prmFin_TBImport_Return.Value) <> 0 Then gf_InsertTrialBalance = False
 
         Catch ex As Exception
             gf_InsertTrialBalance = False
@@ -416,7 +420,7 @@ Partial Public Class clsWProcessTB
                                              ByVal cboPeriod As FMerge_LookUp) As Boolean
 
         ' True means the next period of the current fiscal year already has an import for this
-        ' entity and sub group. True is also returned when the next period cannot be read, so
+        ' entity. True is also returned when the next period cannot be read, so
         ' the caller treats both cases as blocking.
         Try
             Dim lDSPeriod As New DataSet
@@ -452,8 +456,7 @@ Partial Public Class clsWProcessTB
                         & pf_SqlText(gCompanyCode) & "'AND " _
                         & "      ISNULL(EntityCode,0)=ISNULL('" _
                         & pf_SqlText(cboEntity.Text("Fin_Entity_Main_Code")) & "',0) AND " _
-                        & "      ISNULL(SubGroupCode,0)=ISNULL('" _
-                        & pf_SqlText(cboSubGroup.Text("Fin_Entity_Main_Code")) & "',0) AND " _
+                        & "      ISNULL(SubGroupCode,0)=0 AND " _
                         & "      Fin_Period_Code ='" _
                         & pf_SqlText(lDtPeriod.Rows(0).Item("MaxFinPeriodCode")) & "'"
 
@@ -560,6 +563,7 @@ Partial Public Class clsWProcessTB
         ' in its grouped display form. An empty grid shows formatted zeros.
         txtTotalDebit.Text = FormatNumber(txtTotalDebit.Text, True)
         txtTotalCredit.Text = FormatNumber(txtTotalCredit.Text, True)
+        gf_RecalculateDbCr = True
     End Function
 
     ''' <summary>
