@@ -197,6 +197,7 @@ Partial Public Class clsWProcessTB
             End If
             Return gf_SegmentValidation
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
     End Function
@@ -525,7 +526,7 @@ Partial Public Class clsWProcessTB
                             Dim drTemp() = .Select("AccSource='" & sAccsource & "'")
                             If drTemp.Length > 0 Then
                                 ' If this value cannot convert to Integer, the exception is
-                                ' swallowed and the result stays at its default of 0. A Nothing
+                                ' reported and the result stays at its default of 0. A Nothing
                                 ' Accsource fails at Replace above and also gives 0.
                                 sTBImportTrxCode = (drTemp(0).Item("Fin_TBImport_Trx_Code"))
 
@@ -541,9 +542,10 @@ Partial Public Class clsWProcessTB
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
-        ' No error is reported on any path, so 0 from a failure looks the same as 0 from no match.
+        ' A failure is reported through the error handler, though the returned 0 matches no match.
         Return sTBImportTrxCode
     End Function
 End Class
