@@ -40,12 +40,14 @@ Partial Public Class clsWProcessTB
 
 
                 Dim dsCheckSegment As DataSet = clsConnection.gf_ExecuteStoredProcedureDataSet(True, CommandType.StoredProcedure, sSPName, prmGroupCode, prmSubGroupCode, prmEntityCode, prmPeriodCode)
+                gf_UpdateSegment = True
 
 
             End If
 
         Catch ex As Exception
-
+            gf_UpdateSegment = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
@@ -83,12 +85,14 @@ Partial Public Class clsWProcessTB
                 prmPeriodCode.Value = sPeriodCode
 
                 Dim dsCheckSegment As DataSet = clsConnection.gf_ExecuteStoredProcedureDataSet(True, CommandType.StoredProcedure, sSPName, prmGroupCode, prmSubGroupCode, prmEntityCode, prmPeriodCode)
+                gf_UpdateSegmentMultiPeriod = True
 
 
             End If
 
         Catch ex As Exception
-
+            gf_UpdateSegmentMultiPeriod = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
@@ -152,7 +156,10 @@ Partial Public Class clsWProcessTB
                 .ReturnValue = "Percentage"
                 .AllowTextValidating = False
             End With
+            gf_InitialiazeOCIPercentage = True
         Catch ex As Exception
+            gf_InitialiazeOCIPercentage = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -486,7 +493,7 @@ Partial Public Class clsWProcessTB
                                 If Not gf_OCITBValidationSec(lDSOCI, .Item(0)) Then
                                     ' A code is listed only once even if several rows carry it, so
                                     ' iError counts distinct unassigned codes, not rows.
-                                    Dim dtFoundRow As DataRow() = dtValidation.Select("Code = '" & .Item(0) & "'")
+                                    Dim dtFoundRow As DataRow() = dtValidation.Select("Code = '" & Replace(.Item(0).ToString, "'", "''") & "'")
                                     If dtFoundRow.Length = 0 Then
                                         iError += 1
                                         Dim dtRow As DataRow = dtValidation.NewRow()
@@ -516,6 +523,7 @@ Partial Public Class clsWProcessTB
             ' An exception returns False without adding an error row. The grid is not rebound in
             ' that case and keeps its earlier contents.
             gf_OCITBValidation = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -638,18 +646,18 @@ Partial Public Class clsWProcessTB
             myAssembly = Assembly.Load(myAssemblyName)
 
             ' If the type is not found, GetObj is Nothing and CreateInstance throws. The Catch
-            ' swallows this, so no report opens and False is returned.
+            ' reports this, so no report opens and False is returned.
             GetObj = myAssembly.GetType("ValsaNo.clsRptOtherCategoryImport")
             clsExtension = Activator.CreateInstance(GetObj)
 
             With clsExtension
                 ' The method is bound by name at run time. The argument count and order must match
-                ' gf_ProcessReport, or the call fails and the empty Catch hides the failure.
+                ' gf_ProcessReport, or the call fails and the Catch reports the failure.
                 CallByName(clsExtension, "gf_ProcessReport", CallType.Method, fTempRep, New Rpt_Container, cboPeriod, cboPeriod, cboEntity, fParentForm)
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
