@@ -64,7 +64,7 @@ Partial Public Class clsWProcessTB
                                 ' The value is kept both as an Object for the later SQL and
                                 ' parameters, and in the ByRef integer for the caller.
                                 sPeriodCode = .Rows(0)(0)
-                                intPreviousPeriodCode = .Rows(0)(0)
+                                If Not IsDBNull(.Rows(0)(0)) Then intPreviousPeriodCode = .Rows(0)(0)
                             End If
                         End With
                     End If
