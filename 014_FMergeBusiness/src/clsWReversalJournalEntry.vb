@@ -29,10 +29,11 @@ Public Class clsWReversalJournalEntry
             End With
             clsExtended.gf_retrieveLookUpPeriod(cboPeriod, "")
             lblPeriod.Text = pgTransactionYearType
+            gf_IntializeForm = True
             Exit Function
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
