@@ -168,6 +168,7 @@ Public Class clsWReversalJournalEntryRatio
             txtVariance.Text = FormatNumber(txtVariance.Text, False)
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -277,6 +278,7 @@ Public Class clsWReversalJournalEntryRatio
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -440,6 +442,7 @@ Public Class clsWReversalJournalEntryRatio
             ' Assigned only after the insert returns, so on an exception the caller's code keeps
             ' its incoming value.
             sFinReversalJournalCode = paramFinReversalReturnCode.Value
+            gf_SaveReversalJournal = True
 
         Catch ex As Exception
             clsConnection.gf_RollbackTrans()
