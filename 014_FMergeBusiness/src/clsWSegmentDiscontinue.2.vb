@@ -146,6 +146,7 @@ Function gf_ImportInitialize(ByRef dgvSegmentImport As DrateTix.FMerge_DataGridV
             End With
 
         Catch ex As Exception
+            gf_ImportInitialize = False
             gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
@@ -358,8 +359,11 @@ Function gf_ImportInitialize(ByRef dgvSegmentImport As DrateTix.FMerge_DataGridV
             objClsRpt = Activator.CreateInstance(objClsRptType)
             CallByName(objClsRpt, "gf_ProcessReport", CallType.Method, objForm, New MelbeTor.Rpt_Container, ConsolidationPeriod, _
                        cboPeriod, cboEntity, Level, chkIncludeEndTag, chkIncludeNoAmount, rbtnBusiness, rbtnCustomer, rbtnAssets, fParentForm)
+            gf_InitializeReport = True
 
         Catch ex As Exception
+            gf_InitializeReport = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
