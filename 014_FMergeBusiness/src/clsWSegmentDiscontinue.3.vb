@@ -157,7 +157,7 @@ Partial Public Class clsWSegmentDiscontinue
         Dim sCOAMasterCode As String
 
         Try
-            ' The result is False only when an exception is raised. The delete runs before any
+            ' The result is False when an exception is raised or the reversal fails. The delete runs before any
             ' reversal, so a failure in the reversal still leaves the earlier import deleted.
             gf_ClearDuplicateSegmentDiscontinue = True
 
@@ -214,8 +214,10 @@ Partial Public Class clsWSegmentDiscontinue
             ' posting.
             If sJournalCode <> "0" Then
                 'Reverse journal and insert the journal record back (AddON)
-                gf_ImportDisSeg(cboEntity, sFinPeriodCode, sJournalCode, rbtnBusiness, rbtnCustomer, rbtnAssets, _
-                                dtblSegment, sDescription, sImportMethod, sImportPeriodCode)
+                If gf_ImportDisSeg(cboEntity, sFinPeriodCode, sJournalCode, rbtnBusiness, rbtnCustomer, rbtnAssets, _
+                                dtblSegment, sDescription, sImportMethod, sImportPeriodCode) = False Then
+                    gf_ClearDuplicateSegmentDiscontinue = False
+                End If
             End If
         Catch ex As Exception
             gf_ClearDuplicateSegmentDiscontinue = False
@@ -489,7 +491,7 @@ Partial Public Class clsWSegmentDiscontinue
 
                             End If
                         End With
-                        ProgressBarCOA.Increment(lRow)
+                        ProgressBarCOA.Increment(1)
                     Next lRow
                 End If
             End With
