@@ -100,11 +100,11 @@ Partial Public Class clsWSegmentDiscontinue
                                                 If clsExtended.IsDBStrNull(.Rows(iRow).Item(0).ToString) <> "" Then
                                                     If gf_ImportDiscontinueSegmentCheck(cboEntity, objParam13.Value, rbtnBusiness, rbtnCustomer, rbtnAssets, .Rows(iRow).Item(0), dtblSegment, sDescription, sImportMethod, sImportPeriodCode) = False Then
                                                         objParam15.Value = clsExtended.IsDBStrNull(.Rows(iRow).Item(0))
-                                                        sSQL = lExcelDataset.Tables(0).Columns(0).Caption & " = '" & objParam15.Value & "'"
+                                                        sSQL = lExcelDataset.Tables(0).Columns(0).Caption & " = '" & Replace(objParam15.Value, "'", "''") & "'"
                                                         drSelected = lExcelDataset.Tables(0).Select(sSQL)
+                                                        dblCredit = 0 : dblDebit = 0
                                                         If drSelected.Length > 0 Then
                                                             For k = 0 To drSelected.Length - 1
-                                                                dblCredit = 0 : dblDebit = 0
                                                                 dblCredit += clsExtended.IsDBNumberNull(drSelected(k).Item(iNoOfColumn))
                                                                 dblDebit += clsExtended.IsDBNumberNull(drSelected(k).Item(m))
                                                             Next
@@ -146,11 +146,11 @@ Partial Public Class clsWSegmentDiscontinue
                                     If clsExtended.IsDBStrNull(.Rows(iRow).Item(0).ToString) <> "" Then
                                         If gf_ImportDiscontinueSegmentCheck(cboEntity, objParam13.Value, rbtnBusiness, rbtnCustomer, rbtnAssets, .Rows(iRow).Item(0), dtblSegment, sDescription, sImportMethod, sImportPeriodCode) = False Then
                                             objParam15.Value = clsExtended.IsDBStrNull(.Rows(iRow).Item(0))
-                                            sSQL = lExcelDataset.Tables(0).Columns(0).Caption & " = '" & objParam15.Value & "'"
+                                            sSQL = lExcelDataset.Tables(0).Columns(0).Caption & " = '" & Replace(objParam15.Value, "'", "''") & "'"
                                             drSelected = lExcelDataset.Tables(0).Select(sSQL)
+                                            dblCredit = 0 : dblDebit = 0
                                             If drSelected.Length > 0 Then
                                                 For k = 0 To drSelected.Length - 1
-                                                    dblCredit = 0 : dblDebit = 0
                                                     dblCredit += clsExtended.IsDBNumberNull(drSelected(k).Item(iNoOfColumn))
                                                     dblDebit += clsExtended.IsDBNumberNull(drSelected(k).Item(m))
                                                 Next
@@ -258,7 +258,8 @@ Partial Public Class clsWSegmentDiscontinue
             End With
             gf_DiffRate = gf_DiffRate
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, True)
+            gclsError.gf_ErrorHandler(ex, False)
+            Throw
         Finally
         End Try
     End Function
@@ -293,7 +294,7 @@ Partial Public Class clsWSegmentDiscontinue
                                 With .Rows(iRowIndex)
                                     If clsExtended.IsDBStrNull(.Item(0)) <> "" Then
                                         If gf_TBValidationSec(.Item(0), cboEntity) = False Then
-                                            drSelected = dtblErrorList.Select("Code = '" & .Item(0) & "'")
+                                            drSelected = dtblErrorList.Select("Code = '" & Replace(.Item(0), "'", "''") & "'")
                                             If drSelected.Length = 0 Then
                                                 lNoOfError = lNoOfError + 1
                                                 dtrow2 = dtblErrorList.NewRow()
@@ -319,6 +320,7 @@ Partial Public Class clsWSegmentDiscontinue
             gf_TBValidation = bflag
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             gf_TBValidation = False
         Finally
         End Try
