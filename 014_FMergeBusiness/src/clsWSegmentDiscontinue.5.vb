@@ -53,7 +53,7 @@ Partial Public Class clsWSegmentDiscontinue
                                             ' Keeps one error per Code and Segment pair. Quotes in
                                             ' the segment are doubled so the value stays a literal
                                             ' in the DataTable filter.
-                                            larrDr = ltblGridData.Select("Code = '" & .Item(0) & "' AND " & "Segment = '" & IsDBStrNull(.Item(2)).Replace("'", "''") & "'")
+                                            larrDr = ltblGridData.Select("Code = '" & IsDBStrNull(.Item(0)).Replace("'", "''") & "' AND " & "Segment = '" & IsDBStrNull(.Item(2)).Replace("'", "''") & "'")
                                             If larrDr.Length = 0 Then
                                                 intTotalErrors = intTotalErrors + 1
                                                 loRow = ltblGridData.NewRow()
@@ -80,6 +80,7 @@ Partial Public Class clsWSegmentDiscontinue
         Catch ex As Exception
             ' If an exception is thrown before the grid is bound, it keeps its previous contents.
             gf_SegmentValidation = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
     ''' <summary>
