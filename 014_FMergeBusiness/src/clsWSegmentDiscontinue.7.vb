@@ -347,25 +347,30 @@ Partial Public Class clsWSegmentDiscontinue
             Dim proc As Process
 
             x1 = New Microsoft.Office.Interop.Excel.Application()
-            ' The path must match the file gf_ExecuteExcel just wrote: sExportFileName has no
-            ' extension, and ".xls" is added here.
-            y1 = x1.Workbooks.Open(sExportPath & "\" & sExportFileName & ".xls")
-            x1.Visible = False
-            z1 = y1.Worksheets(1)
-
-            z1.Name = "TB"
-
-            x1.DisplayAlerts = False
-            ' Overwrites the file written by gf_ExecuteExcel. Alerts are off only around this
-            ' call, so the replace prompt cannot block a hidden instance.
-            y1.SaveAs(sExportPath & "\" & sExportFileName & ".xls", True)
-            x1.DisplayAlerts = True
-            y1.Close()
-            x1.Quit()
-            ' The process id is read from the window handle while x1 still refers to the
+            ' The process id is read from the window handle while x1 still refers to the running
             ' application, so the Excel process can be ended below. Quit alone does not end it
             ' while interop references remain.
             GetWindowThreadProcessId(x1.Hwnd, pid)
+            Try
+                ' The path must match the file gf_ExecuteExcel just wrote: sExportFileName has no
+                ' extension, and ".xls" is added here.
+                y1 = x1.Workbooks.Open(sExportPath & "\" & sExportFileName & ".xls")
+                x1.Visible = False
+                z1 = y1.Worksheets(1)
+
+                z1.Name = "TB"
+
+                x1.DisplayAlerts = False
+                ' Overwrites the file written by gf_ExecuteExcel. Alerts are off only around this
+                ' call, so the replace prompt cannot block a hidden instance.
+                y1.SaveAs(sExportPath & "\" & sExportFileName & ".xls", True)
+                x1.DisplayAlerts = True
+                y1.Close()
+                x1.Quit()
+            Catch
+                If pid <> IntPtr.Zero Then Process.GetProcessById(pid.ToInt32).Kill()
+                Throw
+            End Try
             x1 = Nothing
             y1 = Nothing
             z1 = Nothing
