@@ -30,10 +30,11 @@ Partial Public Class clsWSegmentDiscontinue : Inherits clsWProcessTB
 
         With cboEntity
             .ConnectionString = strConnection
-            ' DISTINCT covers the holding company code too. An entity whose history rows have
-            ' different holding companies comes back once per holding company.
+            ' The holding company code is taken once per entity, so DISTINCT gives one row per
+            ' entity even when its history rows have different holding companies.
             .SetQuerry = "SELECT DISTINCT M_Entity_Main.Fin_Entity_Main_Code, M_Entity_Main.Description " & _
-                            ", Trx_Entity_History.Imediate_Holding_Company_Code" & _
+                            ", (SELECT MAX(H.Imediate_Holding_Company_Code) FROM Trx_Entity_History H WITH (NOLOCK)" & _
+                            " WHERE H.Fin_Entity_Main_Code = M_Entity_Main.Fin_Entity_Main_Code) AS Imediate_Holding_Company_Code" & _
                          " FROM M_Entity_Main WITH (NOLOCK) " & _
                          " INNER JOIN Trx_Entity_History WITH (NOLOCK) " & _
                          " ON M_Entity_Main.Fin_Entity_Main_Code=Trx_Entity_History.Fin_Entity_Main_Code "
