@@ -77,7 +77,10 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                 Me.Close()
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            If gf_ValidateAllowViewForm("AdvInterCoSetup", UserGroupId, False) = False Then
+                Me.Close()
+            End If
         End Try
 
     End Sub
