@@ -46,14 +46,14 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                         sEntityCode = .Rows(e.RowIndex).Cells(.Columns("Fin_Entity_Main_Code").Index).Value
                         sEntityRef = .Rows(e.RowIndex).Cells(.Columns("EntityReference").Index).Value
                         ' An entity gets at most one elimination row. A row counts as existing
-                        ' only when both its SellEntity tag and its EntityReference tag match.
+                        ' only when both its SellEntity tag and its EntityReference value match.
                         If dgvElimination.Rows.Count > 0 Then
                             For i = 0 To dgvElimination.Rows.Count - 1
                                 ' Rows with a blank SellEntity tag are skipped in the duplicate
                                 ' check.
                                 If FMergeBusiness.clsExtended.IsDBStrNull(dgvElimination.Rows(i).Cells("SellEntity").Tag) <> "" Then
                                     If dgvElimination.Rows(i).Cells("SellEntity").Tag = sEntityCode And _
-                                        dgvElimination.Rows(i).Cells("EntityReference").Tag = sEntityRef Then
+                                        FMergeBusiness.clsExtended.IsDBStrNull(dgvElimination.Rows(i).Cells("EntityReference").Value) = sEntityRef Then
                                         iEntityExist = 1
                                         Exit For
                                     End If
