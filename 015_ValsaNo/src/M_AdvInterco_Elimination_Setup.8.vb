@@ -38,7 +38,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                         dgrExcludeCOAEntity.Cells(0).Tag = dtCOAEntityExclusion.Rows(irowinx)("EntityCode") & "|" & dtCOAEntityExclusion.Rows(irowinx)("EntityReference")
                         dgrExcludeCOAEntity.Cells(1).Tag = dtCOAEntityExclusion.Rows(irowinx)("EntityCodeII") & "|" & dtCOAEntityExclusion.Rows(irowinx)("EntityReferenceII")
 
-                        If dtCOAEntityExclusion.Rows(irowinx)("AccCode") Is System.DBNull.Value Or dtCOAEntityExclusion.Rows(irowinx)("AccCode") Is "" Then
+                        If dtCOAEntityExclusion.Rows(irowinx)("AccCode") Is System.DBNull.Value OrElse CStr(dtCOAEntityExclusion.Rows(irowinx)("AccCode")) = "" Then
                             dgrExcludeCOAEntity.Cells(4).Value = True ' Entire entity will be excluded
                             dgrExcludeCOAEntity.Cells(2).Value = ""
                             dgrExcludeCOAEntity.Cells(3).Value = ""
