@@ -97,14 +97,16 @@ Partial Public Class M_InterCoDiv_Main
                                     FMerge.SplashFrom.LoadingCircle1.Active = False
                                     Application.DoEvents()
 
-                                Catch
+                                Catch exSave As Exception
                                     ' This repeats the normal cleanup, so an exception during the
                                     ' save or the reload still restores the cursor and stops the
                                     ' loading circle.
+                                    blnLoadForm = False
                                     Me.Cursor = Cursors.Default
                                     Application.DoEvents()
-                                    FMerge.SplashFrom.LoadingCircle1.Active = False
+                                    If FMerge.SplashFrom IsNot Nothing Then FMerge.SplashFrom.LoadingCircle1.Active = False
                                     Application.DoEvents()
+                                    gclsError.gf_ErrorHandler(exSave)
                                 End Try
                             End If
                         End If
