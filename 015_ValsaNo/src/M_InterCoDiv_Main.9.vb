@@ -30,7 +30,7 @@ Partial Public Class M_InterCoDiv_Main
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
     End Sub
@@ -82,7 +82,7 @@ Partial Public Class M_InterCoDiv_Main
 
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
