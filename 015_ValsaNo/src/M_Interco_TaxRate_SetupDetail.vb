@@ -131,9 +131,6 @@ Public Class M_Interco_TaxRate_SetupDetail
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         End If
         mblnDirty = Modified.No
-        ' blnDirty and blnSave end up False after this handler, whatever the prompt answer.
-        blnDirty = False
-        blnSave = False
 
         Me.Hide()
     End Sub
@@ -185,6 +182,7 @@ Public Class M_Interco_TaxRate_SetupDetail
                 End With
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
