@@ -134,6 +134,7 @@ Public Class M_InvTELNODORSetup_Disp
         'To unload the form
         If gf_CloseForm(mblnDirty) = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+            Exit Sub
         End If
         mblnDirty = Modified.Pristine
         blnDirty = False
