@@ -72,6 +72,8 @@ Partial Public Class M_InvTELNODORSetup_Main
                 End If
             End With
         Catch ex As Exception
+            bCellIsChange = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -132,6 +134,8 @@ Partial Public Class M_InvTELNODORSetup_Main
                 End If
             End With
         Catch ex As Exception
+            bCellIsChange = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -187,6 +191,8 @@ Partial Public Class M_InvTELNODORSetup_Main
                 End If
             End With
         Catch ex As Exception
+            bCellIsChange = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -240,6 +246,8 @@ Partial Public Class M_InvTELNODORSetup_Main
                 End If
             End With
         Catch ex As Exception
+            bCellIsChange = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -295,11 +303,13 @@ Partial Public Class M_InvTELNODORSetup_Main
                             frmDisp.Close()
                             frmDisp = Nothing
                         Catch ex As Exception
+                            MsgBox(ex.Message)
                         End Try
                     End If
                 End If
             End With
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
