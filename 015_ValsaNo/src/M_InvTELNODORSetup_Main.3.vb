@@ -196,6 +196,11 @@ Partial Public Class M_InvTELNODORSetup_Main
                 End If
             End With
         Catch ex As System.Exception
+            blnLoadForm = False
+            Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            Application.DoEvents()
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
