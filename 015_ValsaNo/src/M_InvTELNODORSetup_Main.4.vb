@@ -46,6 +46,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
         Try
             ' Does nothing on the first row.
             If iCurRow > 0 Then
@@ -53,9 +54,15 @@ Partial Public Class M_InvTELNODORSetup_Main
                 ' sFinCode must be set before RetrieveFormData, which loads by it. The dirty flag
                 ' is cleared after loading because loading fills the controls. iDeleteDirty is 1
                 ' whenever a saved record is on screen and 0 after the form is cleared.
-                blnLoadForm = True : RetrieveFormData() : blnLoadForm = False : iDeleteDirty = 1 : mblnDirty = Modified.Unmodified
-                ' The row index moves last, so an exception above leaves it on the previous row.
-                ' The exception is reported.
+                blnLoadForm = True
+                If Not RetrieveFormData() Then
+                    Me.sFinCode = sPrevCode
+                    blnLoadForm = False
+                    Exit Sub
+                End If
+                blnLoadForm = False : iDeleteDirty = 1 : mblnDirty = Modified.Unmodified
+                ' The row index moves last, so a failed load leaves it on the previous row, with
+                ' sFinCode put back. The error is reported.
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
@@ -63,13 +70,20 @@ Partial Public Class M_InvTELNODORSetup_Main
         End Try
     End Sub
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
         Try
             ' Does nothing on the last row.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 ' CStr of an empty cell gives "", which the rest of the form treats as a new
                 ' record.
                 Me.sFinCode = CStr(dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_InvTELNODORSetupCode").Value)
-                blnLoadForm = True : RetrieveFormData() : blnLoadForm = False : iDeleteDirty = 1 : mblnDirty = Modified.Unmodified
+                blnLoadForm = True
+                If Not RetrieveFormData() Then
+                    Me.sFinCode = sPrevCode
+                    blnLoadForm = False
+                    Exit Sub
+                End If
+                blnLoadForm = False : iDeleteDirty = 1 : mblnDirty = Modified.Unmodified
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
@@ -133,7 +147,7 @@ Partial Public Class M_InvTELNODORSetup_Main
     End Sub
 
     ''Retrieve Form Data Based on Fin_InvTELNODORSetupCode
-    Private Sub RetrieveFormData()
+    Private Function RetrieveFormData() As Boolean
         Try
             With pclsMInvTELNODORSetup
                 If .gf_RetrieveRecord(sFinCode, dgvTranx, dgvSales, dgvCost, dgvUnrealProf, dgvDTA, cboSellingEntity, cboBuyingEntity, cboPeriod, txtCode, txtDesc, _
@@ -153,11 +167,13 @@ Partial Public Class M_InvTELNODORSetup_Main
 
                     ' The record was just loaded, so it is not counted as edited.
                     mblnDirty = Modified.Unmodified
+                    RetrieveFormData = True
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
-    End Sub
+    End Function
 
     Private Sub ps_DisableEnableControl(ByRef blnControl As Boolean)
         Try
