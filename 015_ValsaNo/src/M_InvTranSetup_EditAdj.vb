@@ -237,8 +237,9 @@ Public Class M_InvTranSetup_EditAdj
 
         If clsData.gf_CloseForm(mblnDirty) = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+            Exit Sub
         End If
-        ' This runs whether or not the user chose to save. The form is hidden rather than closed,
+        ' This runs when the user chose not to save. The form is hidden rather than closed,
         ' so the caller can still read blnDirty and the data tables.
         mblnDirty = clsData.Modified.No
         blnDirty = False
