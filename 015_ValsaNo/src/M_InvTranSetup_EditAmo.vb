@@ -130,6 +130,7 @@ Public Class M_InvTranSetup_EditAmo
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         If clsData.gf_CloseForm(mblnDirty) = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+            Exit Sub
         End If
         mblnDirty = clsData.Modified._NotModify
         blnDirty = False
