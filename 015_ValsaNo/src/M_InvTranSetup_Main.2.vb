@@ -66,9 +66,10 @@ Partial Public Class M_InvTranSetup_Main
 
         'Check User Right
         If Not clsData.gf_ValidateAllowViewForm("AdvInterCoSetup", clsData.UserGroupId, False) Then
-            ' Close does not end this handler, so the opening-year check below still runs even
-            ' when the user may not view the form.
+            ' Return ends this handler after Close, so the opening-year check below runs only
+            ' when the user may view the form.
             Close()
+            Return
         End If
 
         Call validateOpeningYear()
