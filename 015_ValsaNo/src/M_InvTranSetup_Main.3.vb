@@ -221,14 +221,11 @@ Partial Public Class M_InvTranSetup_Main
                     ' The handler ignores its arguments, so passing Nothing is enough to reuse it.
                     cboDispYearFilter_TextChanged(Nothing, Nothing)
                     pS_invisibleTaxButton()
-                Else
-                    ' When the disposal form reports no change, the record is set back to
-                    ' unmodified.
-                    mblnDirty = clsData.Modified.No
                 End If
                 ' This is called after the form returns, so the dialog is closed on both the shown
                 ' and the hidden path.
                 .Close()
+                .Dispose()
                 If blnShowForm = True Then
                     ' This defaults to "No" when dtDispAdjMain has no row for the revise period.
                     Dim dispFullyPPE As String = "No"
@@ -254,7 +251,7 @@ Partial Public Class M_InvTranSetup_Main
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
