@@ -152,6 +152,11 @@ Partial Public Class M_InvTranSetup_Main
                 End If
             End With
         Catch ex As Exception
+            blnLoadForm = False
+            Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            Application.DoEvents()
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
