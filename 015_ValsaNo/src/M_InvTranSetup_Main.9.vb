@@ -109,7 +109,7 @@ Partial Public Class M_InvTranSetup_Main
 
             Call ps_PerPeriodRefresh_Click()
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -306,7 +306,7 @@ Partial Public Class M_InvTranSetup_Main
             blnSaveGenerateValidate = False
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -359,7 +359,7 @@ Partial Public Class M_InvTranSetup_Main
     ''' </summary>
     Private Sub EditAmo_ClickDetail(Optional ByRef blnShowForm As Boolean = True)
         Dim blnFullyDisposed As Boolean
-        Dim oEditAmo As M_InvTranSetup_EditAmo
+        Dim oEditAmo As M_InvTranSetup_EditAmo = Nothing
         Dim dblUnrealProfAdj As Double
         Dim dblDeferAdj As Double
         Dim dblRealisedURPAmt As Double
@@ -419,6 +419,7 @@ Partial Public Class M_InvTranSetup_Main
                         dsAmortize, cboRevisePeriod.Text("FiscalPeriod"), cboReviseYear.Text("FiscalYear"), _
                         cboRevisePeriod.Text("Fin_Period_Code"), cboTaxRateCategory.Text("Fin_TaxRateCode"), dblDeferAdj, dtUsefulLife, Me.chkInfiniteUsefulLife, dblRealisedURPAmt, dblDispTaxRealisedURPAmt, blnFullyDisposed)
 
+            Dim objDirtyBefore As Modified = mblnDirty
 
             With oEditAmo
 
@@ -455,8 +456,8 @@ Partial Public Class M_InvTranSetup_Main
                 ' anything changed.
                 dtUsefulLife = .dtEditUsefulLife
 
-                ' When nothing was edited, mblnDirty is set to No, replacing any earlier
-                ' Modified.Yes.
+                ' When nothing was edited, mblnDirty goes back to its state before the edit
+                ' form opened, since refilling the schedule grid above marks it modified.
                 If .blnDirty = True Then
                     Me.iLatestChangeEachPeriodAmt = .iLatestEditChangeEachPeriodAmt
                     Me.iLatestChangeLastPeriodAmt = .iLatestEditChangeLastPeriodAmt
@@ -467,7 +468,7 @@ Partial Public Class M_InvTranSetup_Main
                     Me.tabAdvanceInterco.SelectTab("TabAmotisedSchedule")
                     Call pS_invisibleTaxButton()
                 Else
-                    mblnDirty = Modified.No
+                    mblnDirty = objDirtyBefore
 
                 End If
 
@@ -476,7 +477,9 @@ Partial Public Class M_InvTranSetup_Main
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+        Finally
+            If oEditAmo IsNot Nothing Then oEditAmo.Dispose()
         End Try
 
     End Sub
