@@ -136,6 +136,10 @@ Public Class M_InvTran_AgrCode_Setup
                             .gf_IntializeForm(Me.dgvSummary)
                             ' iCurRow still holds the old index, so the move is relative to that
                             ' position in the reloaded grid.
+                            If iCurRow >= Me.dgvSummary.dgvData.Rows.Count - 1 Then
+                                ' On the last row, step back one so the saved row itself is reloaded.
+                                iCurRow = Me.dgvSummary.dgvData.Rows.Count - 2
+                            End If
                             NavigateDown()
                             Me.txtDescription.Focus()
                         End If
@@ -247,6 +251,7 @@ Public Class M_InvTran_AgrCode_Setup
 
     Private Sub ClearForm()
         sFinCode = ""
+        iDeleteDirty = 0
         Me.txtDescription.Text = ""
         objError.Clear()
     End Sub
