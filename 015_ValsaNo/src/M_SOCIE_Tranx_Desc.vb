@@ -217,10 +217,11 @@ Public Class M_SOCIE_Tranx_Desc
         With pclsMSOCIETranxDesc
             If .gf_ValidateUserSecurities(True) Then
                 If .gf_Validate(ErrorProvider, txtSubCategoryCode, cboGroup, cboEntity, sFinCode, dgvDetails) Then
-                    .gf_SaveRecord(sFinCode, txtSubCategoryCode, cboGroup, cboEntity, dgvDetails, Me.Name)
-                    ' Cleared before Close so the close path does not ask to save again.
-                    mblnDirty = clsData.Modified.isNotDirty
-                    Me.Close()
+                    If .gf_SaveRecord(sFinCode, txtSubCategoryCode, cboGroup, cboEntity, dgvDetails, Me.Name) Then
+                        ' Cleared before Close so the close path does not ask to save again.
+                        mblnDirty = clsData.Modified.isNotDirty
+                        Me.Close()
+                    End If
                 End If
             End If
         End With
