@@ -120,6 +120,7 @@ Public Class M_TBRawData_Profile
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
 
         Finally
 
