@@ -22,7 +22,8 @@ Partial Public Class M_XBRL_Linkage_SOCIE
                 Me.Close()
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            Me.Close()
         End Try
     End Sub
 
