@@ -66,7 +66,7 @@ Public Class Rpt_CF_W_Recon_ErrorTrack_Tool
         ' forces it off and unchecked.
         If cboEntity.Text.Trim = "" Then
             cboGroup.Enabled = True
-            ps_chkEntityVariance(True)
+            ps_chkEntityVariance(Not chkAllSubCat.Checked)
         Else
             cboGroup.Enabled = False
             ps_chkEntityVariance(False)
@@ -242,7 +242,7 @@ Public Class Rpt_CF_W_Recon_ErrorTrack_Tool
             ps_chkEntityVariance(False)
         Else
             cboMainCategory.Enabled = True
-            cboSubCategory.Enabled = True
+            cboSubCategory.Enabled = cboMainCategory.Text.Trim <> ""
             chkSubCatWithVariance.Enabled = True
             If cboEntity.Text.Trim <> "" Then
                 ps_chkEntityVariance(False)
