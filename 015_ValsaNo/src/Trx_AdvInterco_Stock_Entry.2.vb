@@ -57,6 +57,8 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
             validateOpeningYear()
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            Me.Close()
         End Try
 
     End Sub
