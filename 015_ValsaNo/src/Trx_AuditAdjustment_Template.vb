@@ -67,6 +67,8 @@ Public Class Trx_AuditAdjustment_Template
 
             End With
         Catch ex As Exception
+            MsgBox(ex.Message)
+            Me.Close()
         End Try
     End Sub
 
