@@ -127,6 +127,8 @@ Public Class Trx_BatchImportTBAssociate
                     If .gf_RetrieveRecordAss(dgvDetails, txtImportLocation, cboBatch, ChkAll, False, blnLoadRecord, chkShowAll, True) = True Then
                         If blnCopy = False Then
                             blnExist = True
+                        Else
+                            blnContinue = True
                         End If
                     Else
                         blnExist = False
