@@ -47,6 +47,7 @@ Public Class Trx_BatchImportTB_MultiPeriod
 
         If blnRes = False Then
             Me.Close()
+            Exit Sub
         End If
 
         validateOpeningYear()
