@@ -68,7 +68,7 @@ Partial Public Class Trx_CFReconWorkingTool
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -141,7 +141,7 @@ Partial Public Class Trx_CFReconWorkingTool
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
