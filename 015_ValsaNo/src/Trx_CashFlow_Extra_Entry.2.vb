@@ -27,6 +27,8 @@ Partial Public Class Trx_CashFlow_Extra_Entry
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message)
+            Me.Close()
         End Try
 
     End Sub
