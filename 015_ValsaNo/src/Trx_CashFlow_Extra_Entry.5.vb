@@ -211,8 +211,7 @@ Partial Public Class Trx_CashFlow_Extra_Entry
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnSaveNNew_Click() Handles tlbBsForm.ToolBarbtnSaveNNew_Click
-        ' Any exception during validation, saving or reset is ignored, and the form stays as it
-        ' was.
+        ' Any exception during validation, saving or reset is shown to the user in a message.
         Try
             With pclsTrxCashFlowExtraEntry
                 If .gf_ValidateUserSecurities(True) = True Then
@@ -246,6 +245,7 @@ Partial Public Class Trx_CashFlow_Extra_Entry
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
