@@ -120,8 +120,8 @@ Public Class Trx_Common_COAReferenceList
                             ' The cell's Tag holds the internal reference and its Value holds the
                             ' displayed code.
                             sReturnFinCOACode = CStr(.Rows(e.RowIndex).Cells("COA_Code").Tag)
-                            sReturnCOACode = CStr(.Rows(e.RowIndex).Cells("COA_Code").Value)
-                            sReturnLevel4 = CStr(.Rows(e.RowIndex).Cells("Level4").Value)
+                            sReturnCOACode = Convert.ToString(.Rows(e.RowIndex).Cells("COA_Code").Value)
+                            sReturnLevel4 = Convert.ToString(.Rows(e.RowIndex).Cells("Level4").Value)
                         End With
 
                         blnDirty = True
