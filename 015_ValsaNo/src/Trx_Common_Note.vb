@@ -88,13 +88,13 @@ Public Class Trx_Common_Note
 
 #Region "FMerge ToolBar Event"
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
+        blnDirty = False
         ' Check is there any unsave data before close        
         If clsData.gf_CloseForm(mblnDirty) = Windows.Forms.DialogResult.Yes Then
             ' Save the new data
             Call Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
         End If
         mblnDirty = clsData.Modified.FALSE
-        blnDirty = False
         ' Hiding rather than closing keeps the instance alive, so the public blnDirty can still be
         ' read afterwards.
         Me.Hide()        
