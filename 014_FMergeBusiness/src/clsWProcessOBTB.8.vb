@@ -388,13 +388,22 @@ Partial Public Class clsWProcessOBTB
                         ' types clear only the forex TB and acquisition cost.
                         If sPreAcqType = "NewAcq" Then
                             'Delete record from TrxTB, TrxTBForex, TrxAcquisitionCost
-                            gf_ClearDuplicateTB(sEntityCode, chkImportPreAcq, dtDate, sPreAcqType, "Normal")
+                            If gf_ClearDuplicateTB(sEntityCode, chkImportPreAcq, dtDate, sPreAcqType, "Normal") = False Then
+                                gf_RollbackTrans()
+                                gf_DeleteSelectedPreAcq = False
+                                Exit Function
+                            End If
                         Else
                             ' Positions the investing-entity lookup on this row's
                             ' EntityHistoryCode before clearing the additional acquisition.
                             cboInvestingEntity.ReturnID(dgvPreAcqList.Rows(I).Cells("EntityHistoryCode").Value, "InvestingCompanyCode")
                             'Delete record from TrxTBForex, TrxAcquisitionCost
-                            gf_ClearDuplicateAdditional(sEntityCode, cboInvestingEntity, dtDate)
+                            If gf_ClearDuplicateAdditional(sEntityCode, cboInvestingEntity, dtDate) = False Then
+                                gf_RollbackTrans()
+                                gf_DeleteSelectedPreAcq = False
+                                gclsError.gf_ErrorHandler("Deletion of records fail", MessageBoxButtons.OK, MessageBoxIcon.Warning, True)
+                                Exit Function
+                            End If
                         End If
                     Else
 
