@@ -1362,6 +1362,7 @@ Public Class clsWProcessAssociateTB
 
         Catch ex As Exception
             gf_CheckAcqCorrectPeriod = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function

@@ -2167,6 +2167,7 @@ LoopInner:
             End If
         Catch ex As Exception
             gf_CheckAcqCorrectPeriod = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
