@@ -387,7 +387,7 @@ Public Class clsWProcessOtherInvestmentTB
                     sSql = "SELECT * FROM Trx_PreAcq_TBImport WITH (NOLOCK) WHERE GroupCode='" & gCompanyCode & "' AND " & _
                                 "ISNULL(EntityCode,0)=ISNULL('" & cboEntity.Text("Fin_Entity_Main_Code") & "',0) AND " & _
                                 "ISNULL(SubGroupCode,0)=0 AND " & _
-                                "CONVERT(char(10), Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy") & "' AND " & _
+                                "CONVERT(char(10), Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' AND " & _
                                 "PreAcqType='NewAcq'"
                 Else
                     sSql = "SELECT * FROM Trx_TBImport WITH (NOLOCK) WHERE GroupCode='" & gCompanyCode & "' AND " & _
@@ -1703,7 +1703,7 @@ LoopInner:
                   " Trx_OtherInvestment_TBImport.GroupCode = '" & gCompanyCode & "' AND " & _
                   " ISNULL(Trx_OtherInvestment_TBImport.EntityCode , 0) = ISNULL('" & cboEntity.Text("Fin_Entity_Main_Code") & "', 0) AND " & _
                   " ISNULL(Trx_OtherInvestment_TBImport.SubGroupCode, 0) = '0' AND " & _
-                  " CONVERT(char(10), Trx_OtherInvestment_TBImport.Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy") & "' AND " & _
+                  " CONVERT(char(10), Trx_OtherInvestment_TBImport.Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' AND " & _
                  " Trx_OtherInvestment_TBImport.OthType='" & sImportType & "' AND " & _
                   " Fin_Period_Code=" & gf_Period(dtDate.Value)
 
@@ -1865,7 +1865,7 @@ LoopInner:
        "      Trx_OtherInvestment_TBImport.GroupCode = '" & gCompanyCode & "' AND " & _
        "      ISNULL(Trx_OtherInvestment_TBImport.EntityCode , 0) = ISNULL('" & cboEntity.Text("Fin_Entity_Main_Code") & "', 0) AND " & _
        "      ISNULL(Trx_OtherInvestment_TBImport.SubGroupCode, 0) = '0' AND " & _
-       "      CONVERT(char(10), Trx_OtherInvestment_TBImport.Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy") & "' AND " & _
+       "      CONVERT(char(10), Trx_OtherInvestment_TBImport.Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' AND " & _
        "      Trx_OtherInvestment_TBImport.OthType='" & sImportType & "' AND " & _
        "      Fin_Period_Code='" & gf_Period(dtDate.Value) & "' AND " & _
        "      (Trx_OtherInvestment_TBImport.Forex_Debit <> 0 OR Trx_OtherInvestment_TBImport.Forex_Credit <> 0)"
