@@ -53,9 +53,9 @@ Public Class clsWProcessOtherInvestmentDisposal
                 .Columns.Insert(0, New FMerge_DataGridViewEntry.CalendarColumn)
                 .Columns(0).HeaderText = "Date"
                 .Columns(0).Tag = "Trx_Date"
-                ' Widths come from header text lengths. Here Len("Date") = 4. Below, for example,
-                ' Len("Date") * 60 = 240 and Len("Account Code") * 25 = 300.
-                .Columns(0).Width = Len(.Columns(0).HeaderText)
+                ' Widths come from header text lengths, for example Len("Date") * 60 = 240 and
+                ' Len("Account Code") * 25 = 300.
+                .Columns(0).Width = Len(.Columns(0).HeaderText) * 60
 
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Account Code"

@@ -43,7 +43,7 @@ Public Class clsWProcessOtherInvestmentTB
             .Columns.Insert(0, New DrateTix.FMerge_DataGridViewEntry.CalendarColumn)
             .Columns(0).HeaderText = "Date"
             .Columns(0).Tag = "Trx_Date"
-            .Columns(0).Width = Len(.Columns(0).HeaderText)
+            .Columns(0).Width = Len(.Columns(0).HeaderText) * 60
 
             'Account Code
             .Columns.Insert(1, New DrateTix.FMerge_DataGridViewEntry.LookupColumn)
