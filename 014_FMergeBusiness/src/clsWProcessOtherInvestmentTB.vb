@@ -259,7 +259,7 @@ Public Class clsWProcessOtherInvestmentTB
                         gclsError.gf_ErrorHandler("The Code is '" & dtCOA.Rows(i).Item(0) & "' and Description is '" & dtCOA.Rows(i).Item(1) & "' not found, please perform Chart of Account Mapping before proceed.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
                     End If
 
-                    ProgressBar.Increment(i)
+                    ProgressBar.Increment(1)
                 Next
                 dtCOA = Nothing
             End If
@@ -593,7 +593,7 @@ Public Class clsWProcessOtherInvestmentTB
                             End With
                             gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sprocName, paramGroupCode, paramSubGroupCode, paramEntityCode, paramFinPeriod, paramTrxDate, paramAccSource, paramDebit, paramCredit, paramOthType, paramInvestCoCode, paramForexRate, ParamForexClosingRate)
                         End If
-                        ProgressBar.Increment(i)
+                        ProgressBar.Increment(1)
                     Next
                 End With
             End If
@@ -1660,7 +1660,7 @@ LoopInner:
                     End If
                 End If
 
-                ProgressBarCOA.Increment(i)
+                ProgressBarCOA.Increment(1)
             Next
 
             gf_CommitTrans()
