@@ -33,4 +33,23 @@ Public Class OCIResultTests
         End With
     End Sub
 
+    ''' <summary>
+    ''' The associate OCI batch validates its ticked rows first; a ticked row whose percentage the user
+    ''' cleared is refused, with the error shown, rather than passed on to the run.
+    ''' </summary>
+    <Fact>
+    Public Sub AssociateBatchRowWithClearedPercentageIsRefused()
+        Dim dgvDetail As New FMerge_DataGridViewEntry With {.AllowUserToAddRows = False}
+        dgvDetail.Columns.Add(New DataGridViewCheckBoxColumn With {.Name = "Select"})
+        dgvDetail.Columns.Add("Entity", "Entity")
+        dgvDetail.Columns.Add("InvestingCompany", "Investing Company")
+        dgvDetail.Columns.Add("Percentage", "% of Shareholding")
+        dgvDetail.Rows.Add(True, "Associate A", "Holding B", DBNull.Value)
+        Dim cboBatch As New FMerge_LookUp With {.Text = "Batch 1"}
+
+        Using New SetupMessageBoxCloser
+            Assert.False(New clsWProcessAssociate().gf_Validate(New ErrorProvider, dgvDetail, cboBatch, New FMerge_TextBox))
+        End Using
+    End Sub
+
 End Class
