@@ -295,6 +295,7 @@ Partial Public Class clsWProcessTB
             End If
             Return gf_SegmentValidationMultiPeriod
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
     End Function
@@ -399,6 +400,7 @@ Partial Public Class clsWProcessTB
             End If
             Return gf_SegmentYTDValidation
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
     End Function
@@ -503,6 +505,7 @@ Partial Public Class clsWProcessTB
             End If
             Return gf_SegmentYTDValidationMultiPeriod
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
     End Function
