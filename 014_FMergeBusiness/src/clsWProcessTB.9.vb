@@ -29,6 +29,11 @@ Partial Public Class clsWProcessTB
 
             gf_Validate = True
 
+            ' The location overload clears the error provider, so it runs before any mark is set.
+            If Not gf_Validate(ErrorProvider, txtLocation, blnTBRawData) Then
+                gf_Validate = False
+            End If
+
             ' Every check runs, not just the first failing one, so all missing setup and field
             ' errors are shown together. Any failure sets the result to False.
             If clsExtended.gf_DetermineIsProfitAndLossExists = False Then
@@ -72,10 +77,6 @@ Partial Public Class clsWProcessTB
                 gf_Validate = False
             End If
 
-            If Not gf_Validate(ErrorProvider, txtLocation, blnTBRawData) Then
-                gf_Validate = False
-            End If
-
             ' The rate must be positive. This same text is later sent as @ForexAverageRate.
             If txtCurRate.Text <= 0 Then
                 ErrorProvider.SetError(txtCurRate, clsError.resourcesError.GetString("InvalidForex"))
@@ -85,7 +86,8 @@ Partial Public Class clsWProcessTB
             Exit Function
 
         Catch ex As Exception
-
+            gf_Validate = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
