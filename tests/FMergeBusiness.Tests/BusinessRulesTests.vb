@@ -242,4 +242,39 @@ Public Class BusinessRulesTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ImportedTrialBalanceTotalsLeaveTheRoundingDifferenceBoxAsItIs()
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Dim dg As New DrateTix.FMerge_DataGridViewEntry With {.AllowUserToAddRows = False}
+        dg.Columns.Add("Forex_ImportDebit", "Debit")
+        dg.Columns.Add("Forex_ImportCredit", "Credit")
+        dg.Rows.Add(1500, 0)
+        dg.Rows.Add(DBNull.Value, 1200)
+        Dim txtDebit As New DrateTix.FMerge_NumberBox, txtCredit As New DrateTix.FMerge_NumberBox
+        Dim txtRoundDiff As New DrateTix.FMerge_NumberBox With {.Text = "0.05"}
+
+        Assert.True(New clsWProcessTB().gf_RecalculateDbCr(dg, txtDebit, txtCredit, txtRoundDiff))
+        Assert.Equal(1500.0, CDbl(txtDebit.Text))
+        Assert.Equal(1200.0, CDbl(txtCredit.Text))
+        Assert.Equal(0.05, CDbl(txtRoundDiff.Text))
+        ' The disposal wizard passes no difference box.
+        Assert.True(New clsWProcessTB().gf_RecalculateDbCr(dg, txtDebit, txtCredit, Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub ForexRateMarkIsClearedOnceTheRateIsCorrected()
+        Dim dg As New DrateTix.FMerge_DataGridViewEntry With {.AllowUserToAddRows = False}
+        For i As Integer = 0 To 5
+            dg.Columns.Add("C" & i, "C" & i)
+        Next
+        dg.Rows.Add("1100", "Cash", 0, 0, 0, -1.5)
+        Dim pclsWProcessTB As New clsWProcessTB
+
+        Assert.False(pclsWProcessTB.gf_ValidateTBForexRate(dg, New ErrorProvider))
+        Assert.NotEqual("", dg.Rows(0).Cells(5).ErrorText)
+        dg.Rows(0).Cells(5).Value = 1.5
+        Assert.True(pclsWProcessTB.gf_ValidateTBForexRate(dg, New ErrorProvider))
+        Assert.Equal("", dg.Rows(0).Cells(5).ErrorText)
+    End Sub
+
 End Class
