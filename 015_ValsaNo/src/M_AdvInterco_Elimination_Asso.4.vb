@@ -291,11 +291,11 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                         strICReference = .Item(.Columns("EntityReference").Index, e.RowIndex).Value
                         If dgvShareholding.Rows.Count > 0 Then
                             For i = 0 To dgvShareholding.Rows.Count - 1
-                                ' A row matches on both the entity code Tag and the reference Tag,
+                                ' A row matches on both the entity code Tag and the reference value,
                                 ' so ticking the same entity again adds no duplicate.
                                 If IsDBStrNull(dgvShareholding.Rows(i).Cells("SellEntity").Tag) <> "" Then
                                     If dgvShareholding.Rows(i).Cells("SellEntity").Tag = strICCode And _
-                                        dgvShareholding.Rows(i).Cells("EntityReference").Tag = strICReference Then
+                                        IsDBStrNull(dgvShareholding.Rows(i).Cells("EntityReference").Value) = strICReference Then
                                         iRowCount = 1
                                         Exit For
                                     End If
