@@ -63,15 +63,18 @@ Partial Public Class M_AdvInterco_Elimination_Asso
         End Try
     End Sub
     Private Sub dgvShareholding_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvShareholding.CellEndEdit
+        Dim sFormatted As String
         With dgvShareholding
             If .SelectedCells.Count > 0 Then
                 .SelectedCells(0).ErrorText = ""
                 If e.ColumnIndex = .Columns("Percentage").Index Then
-                    DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("Percentage").Index, e.RowIndex).Value))
+                    sFormatted = DrateTix.clsExtend.gf_NumBoxFormatNumber(.Item(.Columns("Percentage").Index, e.RowIndex).Value)
+                    If sFormatted <> clsExtended.IsDBStrNull(.Item(.Columns("Percentage").Index, e.RowIndex).Value) Then .Item(.Columns("Percentage").Index, e.RowIndex).Value = sFormatted
                     .Item(.Columns("Percentage").Index, e.RowIndex).Style.BackColor = Color.White
                 End If
                 If e.ColumnIndex = .Columns("NCI").Index Then
-                    DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("NCI").Index, e.RowIndex).Value))
+                    sFormatted = DrateTix.clsExtend.gf_NumBoxFormatNumber(.Item(.Columns("NCI").Index, e.RowIndex).Value)
+                    If sFormatted <> clsExtended.IsDBStrNull(.Item(.Columns("NCI").Index, e.RowIndex).Value) Then .Item(.Columns("NCI").Index, e.RowIndex).Value = sFormatted
                     .Item(.Columns("NCI").Index, e.RowIndex).Style.BackColor = Color.White
                 End If
             End If
@@ -136,7 +139,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                 End If
             End With
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub dgvEffectivePercentage_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles dgvEffectivePercentage.CellBeginEdit
@@ -153,15 +156,18 @@ Partial Public Class M_AdvInterco_Elimination_Asso
         End Try
     End Sub
     Private Sub dgvEffectivePercentage_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvEffectivePercentage.CellEndEdit
+        Dim sFormatted As String
         With dgvEffectivePercentage
             If .SelectedCells.Count > 0 Then
                 .SelectedCells(0).ErrorText = ""
                 If e.ColumnIndex = .Columns("Percentage").Index Then
-                    DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("Percentage").Index, e.RowIndex).Value))
+                    sFormatted = DrateTix.clsExtend.gf_NumBoxFormatNumber(.Item(.Columns("Percentage").Index, e.RowIndex).Value)
+                    If sFormatted <> clsExtended.IsDBStrNull(.Item(.Columns("Percentage").Index, e.RowIndex).Value) Then .Item(.Columns("Percentage").Index, e.RowIndex).Value = sFormatted
                     .Item(.Columns("Percentage").Index, e.RowIndex).Style.BackColor = Color.White
                 End If
                 If e.ColumnIndex = .Columns("NCI").Index Then
-                    DrateTix.clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Item(.Columns("NCI").Index, e.RowIndex).Value))
+                    sFormatted = DrateTix.clsExtend.gf_NumBoxFormatNumber(.Item(.Columns("NCI").Index, e.RowIndex).Value)
+                    If sFormatted <> clsExtended.IsDBStrNull(.Item(.Columns("NCI").Index, e.RowIndex).Value) Then .Item(.Columns("NCI").Index, e.RowIndex).Value = sFormatted
                     .Item(.Columns("NCI").Index, e.RowIndex).Style.BackColor = Color.White
                 End If
             End If
@@ -238,7 +244,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                 End If
             End With
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 #End Region
