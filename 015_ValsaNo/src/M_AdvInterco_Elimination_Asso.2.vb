@@ -47,6 +47,10 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                 Me.Close()
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            If Not clsData.gf_ValidateAllowViewForm("AdvInterCoSetup", clsData.UserGroupId) Then
+                Me.Close()
+            End If
         End Try
     End Sub
 
