@@ -491,7 +491,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                     ' With no account code, the row excludes the entity pair as a whole. The
                     ' all-codes flag in cell 4 is set, and the code cells are blanked and locked
                     ' so no code can be typed.
-                    If dtTemp.Rows(iRowCount)("AccCode") Is System.DBNull.Value Or dtTemp.Rows(iRowCount)("AccCode") Is "" Then
+                    If dtTemp.Rows(iRowCount)("AccCode") Is System.DBNull.Value OrElse CStr(dtTemp.Rows(iRowCount)("AccCode")) = "" Then
                         dgRow.Cells(4).Value = True
                         dgRow.Cells(2).Value = ""
                         dgRow.Cells(3).Value = ""

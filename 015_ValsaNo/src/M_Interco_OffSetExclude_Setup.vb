@@ -503,7 +503,7 @@ Public Class M_Interco_OffSetExclude_Setup
 
                             ' A row without an account code becomes an exclude-all-accounts row:
                             ' ticked, emptied and locked.
-                            If .Rows(i).Item("AccCode") Is DBNull.Value Or .Rows(i).Item("AccCode") Is "" Then
+                            If .Rows(i).Item("AccCode") Is DBNull.Value OrElse CStr(.Rows(i).Item("AccCode")) = "" Then
                                 drRow.Cells(4).Value = True
                                 drRow.Cells(2).Value = ""
                                 drRow.Cells(3).Value = ""
