@@ -290,7 +290,7 @@ Public Class M_Interco_OffSetExclude_Setup
                     .Item(2, e.RowIndex).Value = ""
                     .Item(2, e.RowIndex).Tag = ""
                     .Item(3, e.RowIndex).Value = ""
-                    .Item(2, e.RowIndex).Tag = ""
+                    .Item(3, e.RowIndex).Tag = ""
                 Else
                     .Item(2, e.RowIndex).ReadOnly = False
                     .Item(3, e.RowIndex).ReadOnly = False
