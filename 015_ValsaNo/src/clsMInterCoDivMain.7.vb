@@ -527,7 +527,9 @@ Partial Public Class clsMInterCoDivMain : Inherits clsData
         Catch ex As Exception
             ' Any failure lands here, including a null flag column or a non-numeric account code
             ' in the sort. Controls filled before the failure keep their new values, so the screen
-            ' can be partly loaded when this returns False.
+            ' can be partly loaded when this returns False. The error is shown here, as the form
+            ' says nothing on False.
+            gclsError.gf_ErrorHandler(ex, True)
             gf_RetrieveRecord = False
         End Try
 
