@@ -92,14 +92,14 @@ Public Class M_Interco_TaxRate_Setup
     Private Sub dgvDetail_CellEndEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetail.CellEndEdit
         Try
             If dgvDetail.Rows.Count > 0 Then
-                ' This assumes a cell is still selected once editing ends.
-                dgvDetail.SelectedCells(0).ErrorText = ""
+                dgvDetail.Item(e.ColumnIndex, e.RowIndex).ErrorText = ""
                 ' Column 2 holds the year rate and column 0 the Fin_Year_Code. A blank rate is
                 ' stored as a formatted zero before it is pushed to the periods.
                 dgvDetail.Item(2, e.RowIndex).Value = gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(dgvDetail.Item(2, e.RowIndex).Value))
                 gf_UpdatePeriodAmt(dgvDetail.Item(0, e.RowIndex).Value, dgvDetail.Item(2, e.RowIndex).Value)
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
    
     End Sub
@@ -183,11 +183,9 @@ Public Class M_Interco_TaxRate_Setup
                     If objDetailEntryOne.blnSave = True Then
                         .Rows(e.RowIndex).Cells("AllowZero").Value = objDetailEntryOne.blnAllowZero
                     End If
-                    ' The dialog's flag replaces the form's dirty state rather than adding to it.
+                    ' The dialog's flag adds to the form's dirty state rather than replacing it.
                     If objDetailEntryOne.blnDirty = True Then
                         mblnDirty = clsData.Modified.Change
-                    Else
-                        mblnDirty = clsData.Modified.NoChange
                     End If
                     objDetailEntryOne.Close()
                 End If
