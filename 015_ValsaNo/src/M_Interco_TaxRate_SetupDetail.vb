@@ -88,12 +88,13 @@ Public Class M_Interco_TaxRate_SetupDetail
     Private Sub dgvDetail_CellEndEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetail.CellEndEdit
         Try
             If dgvDetail.Rows.Count > 0 Then
-                dgvDetail.SelectedCells(0).ErrorText = ""
+                dgvDetail.Item(e.ColumnIndex, e.RowIndex).ErrorText = ""
                 ' Column 4 is rewritten through IsDBNumberNull and the number formatter after each
-                ' edit. Exceptions here are ignored.
+                ' edit.
                 dgvDetail.Item(4, e.RowIndex).Value = gf_NumBoxFormatNumber(CObj(IsDBNumberNull(CObj(dgvDetail.Item(4, e.RowIndex).Value))))
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
