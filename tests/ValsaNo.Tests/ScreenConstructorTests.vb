@@ -58,6 +58,31 @@ Public Class ScreenConstructorTests
     End Sub
 
     ''' <summary>
+    ''' An entity whose elimination row was loaded with the record keeps that one row however
+    ''' often it is ticked; a loaded row holds the reference as its value.
+    ''' </summary>
+    <Fact>
+    Public Sub EliminationSetupKeepsOneRowForAnEntityTickedAgain()
+        Using frm As New ValsaNo.M_AdvInterco_Elimination_Setup
+            Dim dgDetail As FMerge_DataGridViewEntry = Find(frm, "dgDetailEntry")
+            Dim dgElim As FMerge_DataGridViewEntry = Find(frm, "dgvElimination")
+            dgDetail.Columns.Add(New DataGridViewCheckBoxColumn With {.Name = "Select"})
+            For Each sName As String In New String() {"Fin_Entity_Main_Code", "EntityReference", "Description"}
+                dgDetail.Columns.Add(sName, sName)
+            Next
+            For Each sName As String In New String() {"SellEntity", "TaxCategory", "Percentage", "NCI", "EntityReference"}
+                dgElim.Columns.Add(sName, sName)
+            Next
+            dgDetail.Rows.Add(False, "12", "No", "Alpha")
+            dgElim.Rows(dgElim.Rows.Add("Alpha", "", "75.00", "25.00", "No")).Cells("SellEntity").Tag = "12"
+            For Each blnTick As Boolean In New Boolean() {True, False, True}
+                dgDetail.Rows(0).Cells("Select").Value = blnTick
+            Next
+            Assert.Equal(1, dgElim.Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells("SellEntity").Tag) = "12"))
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The forex total follows the manual adjustment as well as the retrieved differences.
     ''' </summary>
     <Fact>
