@@ -52,6 +52,8 @@ Public Class M_Compare_TBCodeCat
                 Close()
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            Close()
         End Try
 
     End Sub
@@ -231,7 +233,7 @@ Public Class M_Compare_TBCodeCat
         bIsLoadForm = False
         tabInfomation.SelectTab("tabpDetails")
         cboEntity.Focus()
-        iDeleteDirty = 1
+        iDeleteDirty = If(sFinCode = "", 0, 1)
         mblnDirty = clsData.Modified.Unchanged
     End Sub
     Private Sub ClearForm()
@@ -294,7 +296,7 @@ Public Class M_Compare_TBCodeCat
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
@@ -366,7 +368,7 @@ Public Class M_Compare_TBCodeCat
                 bIsLoadForm = True
                 RetrieveFormData()
                 bIsLoadForm = False
-                iDeleteDirty = 1
+                iDeleteDirty = If(sFinCode = "", 0, 1)
                 mblnDirty = clsData.Modified.Unchanged
                 iCurRow = iCurRow - 1
             End If
@@ -382,7 +384,7 @@ Public Class M_Compare_TBCodeCat
                 bIsLoadForm = True
                 RetrieveFormData()
                 bIsLoadForm = False
-                iDeleteDirty = 1
+                iDeleteDirty = If(sFinCode = "", 0, 1)
                 mblnDirty = clsData.Modified.Unchanged
                 iCurRow = iCurRow + 1
             End If
@@ -438,6 +440,8 @@ Public Class M_Compare_TBCodeCat
             ' The detail grid is enabled only when a record is actually retrieved.
             If pclsMCompareTBCodeCat.gf_RetrieveRecord(sFinCode, txtCode, txtDescription, cboEntity, dgvDetail) = True Then
                 dgvDetail.Enabled = True
+            Else
+                sFinCode = ""
             End If
         Catch AS_Err As Exception
             gclsError.gf_ErrorHandler(AS_Err)
