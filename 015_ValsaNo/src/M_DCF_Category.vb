@@ -55,6 +55,15 @@ Public Class M_DCF_Category
         Dim bIsValid As Boolean
 
         Try
+            ' The view permission is checked before the form is initialized. Without it the form
+            ' closes and nothing is loaded.
+            bIsValid = clsData.gf_ValidateAllowViewForm("CashFlowSetup", clsData.UserGroupId, False)
+
+            If Not bIsValid Then
+                Me.Close()
+                Exit Sub
+            End If
+
             ' Suppresses the tick-propagation logic while the grids are first filled.
             bIsLoadForm = True
             sFinCode = ""
@@ -69,16 +78,9 @@ Public Class M_DCF_Category
             mblnDirty = clsData.Modified.UNCHANGED
 
             bIsLoadForm = False
-
-            ' The view permission is checked only after the form has been initialized. Without it
-            ' the form closes, and any exception during load is ignored.
-            bIsValid = clsData.gf_ValidateAllowViewForm("CashFlowSetup", clsData.UserGroupId, False)
-
-            If Not bIsValid Then
-                Me.Close()
-            End If
         Catch ex As Exception
-
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -219,9 +221,11 @@ Public Class M_DCF_Category
     Private Sub dgvEntities_CellLeave(ByVal sender As Object, _
                                       ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) _
     Handles dgvEntities.CellLeave
-        ' The Default rule is also applied when the cell is simply left, not only when an edit
-        ' ends.
-        dgvEntities_CellEndEdit(sender, e)
+        ' The Default rule is also applied when a cell with a pending change is left, not only
+        ' when an edit ends.
+        If dgvEntities.IsCurrentCellDirty Then
+            dgvEntities_CellEndEdit(sender, e)
+        End If
     End Sub
     '******************************************************************************
     'Purpose:    Handle Modify Control on Data Change
