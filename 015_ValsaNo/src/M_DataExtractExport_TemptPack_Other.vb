@@ -34,6 +34,13 @@ Public Class M_DataExtractExport_TemptPack_Other
     'Event Load form 
     Private Sub M_DataExtractExport_TemptPack_Other_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
+            ' View rights are checked before the form is initialized. If they fail, the form
+            ' closes from within Load.
+            Dim bValidate As Boolean = gf_ValidateAllowViewForm("DataExtractExpSetup", UserGroupId, False)
+            If Not bValidate Then
+                Me.Close()
+                Exit Sub
+            End If
             'Set IsLoadForm to True
             bIsLoadForm = True
             sFinCode = ""
@@ -45,14 +52,8 @@ Public Class M_DataExtractExport_TemptPack_Other
             mblnDirty = "0"
             'IsLoadForm is False
             bIsLoadForm = False
-            ' View rights are checked only after the form has been initialized. If they fail, the
-            ' form closes from within Load.
-            Dim bValidate As Boolean = gf_ValidateAllowViewForm("DataExtractExpSetup", UserGroupId, False)
-            If Not bValidate Then
-                Me.Close()
-            End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
