@@ -155,10 +155,11 @@ Partial Public Class M_DataExtractExport_TemptSetup
 
                 If .gf_Validate(objError, txtCode, txtDescription, sFinCode, cboDataSource, cboDataFormat, cboPrimary, cboSecondary, txtNumber, cboSegmentType, cboSegmentListing, cboSegment, cboBudgetPlan, cboBudgetJrActual1, cboBudgetJrActual2, cboCFMethod, dgvNTFS) = True Then
 
-                    .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboDataSource, cboDataFormat, cboPrimary, cboSecondary, txtNumber, chkCurrentYrDataOnly, chkYearLeft, cboSegmentType, cboSegmentListing, Me.Name, cboSegment, cboBudgetPlan, cboBudgetJrActual1, cboBudgetJrActual2, cboCFMethod, chkPrimaryIntercoCF1, chkPrimaryIntercoCF2, chkPrimaryIntercoCF3, chkPrimaryIntercoCF4, chkPrimaryIntercoCF5, chkPrimaryIntercoCF6, chkPrimaryIntercoCF7, chkPrimaryIntercoCF8, chkPrimaryIntercoCF9, dgvNTFS, chkInterCoExcludeGrpJr, chkChangePLDivtoRE, chkExcludeAutoReversal)
-                    mblnDirty = clsData.Modified.NotDirty
+                    If .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboDataSource, cboDataFormat, cboPrimary, cboSecondary, txtNumber, chkCurrentYrDataOnly, chkYearLeft, cboSegmentType, cboSegmentListing, Me.Name, cboSegment, cboBudgetPlan, cboBudgetJrActual1, cboBudgetJrActual2, cboCFMethod, chkPrimaryIntercoCF1, chkPrimaryIntercoCF2, chkPrimaryIntercoCF3, chkPrimaryIntercoCF4, chkPrimaryIntercoCF5, chkPrimaryIntercoCF6, chkPrimaryIntercoCF7, chkPrimaryIntercoCF8, chkPrimaryIntercoCF9, dgvNTFS, chkInterCoExcludeGrpJr, chkChangePLDivtoRE, chkExcludeAutoReversal) = True Then
+                        mblnDirty = clsData.Modified.NotDirty
 
-                    Me.Close()
+                        Me.Close()
+                    End If
                 End If
             End If
         End With
