@@ -21,6 +21,8 @@ Public Class M_RJE_Setup_Group
             mblnDirty = FMergeBusiness.clsData.Modified.gbSaved
             If Not FMergeBusiness.clsData.gf_ValidateAllowViewForm("RJETranx", FMergeBusiness.clsData.UserGroupId, False) Then Me.Close()
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            Me.Close()
         End Try
     End Sub
     Private Sub dgvSetup_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvSetup.CellValueChanged
