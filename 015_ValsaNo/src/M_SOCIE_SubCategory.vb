@@ -220,9 +220,10 @@ Public Class M_SOCIE_SubCategory
             If .gf_ValidateUserSecurities(True) = False Then Exit Sub
 
             If .gf_Validate(ErrorProvider, txtSubCategoryCode, txtDescription, cboMainCategory, sFinSubCategoryCode, dgvSubCategory) = True Then
-                .gf_SaveRecord(sFinSubCategoryCode, txtSubCategoryCode, txtDescription, cboMainCategory, chkIsDefault, dgvSubCategory, Me.Name)
-                mblnDirty = DralaNorBusiness.clsData.Modified.NotDirty
-                Me.Close()
+                If .gf_SaveRecord(sFinSubCategoryCode, txtSubCategoryCode, txtDescription, cboMainCategory, chkIsDefault, dgvSubCategory, Me.Name) = True Then
+                    mblnDirty = DralaNorBusiness.clsData.Modified.NotDirty
+                    Me.Close()
+                End If
             End If
         End With
     End Sub
