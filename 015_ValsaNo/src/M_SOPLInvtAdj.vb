@@ -99,9 +99,10 @@ Public Class M_SOPLInvtAdj
         With pclsMSOPLInvtAdj
             If .gf_ValidateUserSecurities(True) Then
                 If .gf_Validate(ErrorProvider, txtCode, txtDescription, cboOpenInv, cboCloseInv, sFinCode) Then
-                    .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboOpenInv, cboCloseInv, Me.Name)
-                    mblnDirty = Modified.No
-                    Me.Close()
+                    If .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboOpenInv, cboCloseInv, Me.Name) Then
+                        mblnDirty = Modified.No
+                        Me.Close()
+                    End If
                 End If
             End If
         End With
