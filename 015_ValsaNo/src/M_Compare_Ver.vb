@@ -180,9 +180,9 @@ Public Class M_Compare_Ver
             End If
 
             '3.save data 
-            .gf_SaveRecord(sFinCode, txtCode, txtDescription, Me.Name)
-            ' Reached only after a successful save; a rights or validation failure exits earlier
-            ' and leaves the form open with its data.
+            If Not .gf_SaveRecord(sFinCode, txtCode, txtDescription, Me.Name) Then Exit Sub
+            ' Reached only after a successful save; a rights, validation or save failure exits
+            ' earlier and leaves the form open with its data.
             mblnDirty = clsData.Modified.No
             Me.Close()
         End With

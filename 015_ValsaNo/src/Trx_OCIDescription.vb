@@ -74,9 +74,10 @@ Public Class Trx_OCIDescription
         With pclsOtherCategory
             If .gf_ValidateUserSecurities(True) = True Then
                 If .gf_Validate(ErrorProvider, txtCode, txtDescription, "save", cboSubCategory, sFinOtherDescriptionCode) Then
-                    .gf_SaveRecord(sFinOtherDescriptionCode, txtCode, txtDescription, cboSubCategory, Name)
-                    mblnDirty = clsData.Modified.No
-                    Me.Close()
+                    If .gf_SaveRecord(sFinOtherDescriptionCode, txtCode, txtDescription, cboSubCategory, Name) Then
+                        mblnDirty = clsData.Modified.No
+                        Me.Close()
+                    End If
                 End If
             End If
         End With

@@ -124,10 +124,11 @@ Public Class Trx_OtherCategory
         With pclsOtherCategory
             If .gf_ValidateUserSecurities(True) = True Then
                 If .gf_Validate(ErrorProvider, Me.txtCode, Me.txtDescription, "save", Me.cboType, sFinOtherCategoryCode) = True Then
-                    .gf_SaveRecord(sFinOtherCategoryCode, Me.txtCode, Me.txtDescription, Me.cboType, Me.Name)
-                    mblnDirty = clsData.Modified.No 'Reset Form Dirty Flag after saving record
-                    'Save Record
-                    Me.Close()
+                    If .gf_SaveRecord(sFinOtherCategoryCode, Me.txtCode, Me.txtDescription, Me.cboType, Me.Name) Then
+                        mblnDirty = clsData.Modified.No 'Reset Form Dirty Flag after saving record
+                        'Save Record
+                        Me.Close()
+                    End If
                 End If
             End If
         End With

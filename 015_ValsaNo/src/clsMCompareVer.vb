@@ -308,6 +308,7 @@ Public Class clsMCompareVer
             FMergeBusiness.clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sStoredProcedure, paramFinCompareVerCode, _
                                                     paramGroupCode, paramCode, paramDesc, _
                                                     IIf(sFinCode = "", paramReturnCode, vbNullString))
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)

@@ -302,6 +302,7 @@ Public Class clsOCIDescription
             ' The output parameter is passed only on insert. On update, Nothing takes its
             ' place.
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sproc, picode, pigroupcode, pivarcode, pivardesc, pisubcat, IIf(sFinOtherDescriptionCode = "", Fin_OtherDescriptionReturn, Nothing))
+            gf_SaveRecord = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
