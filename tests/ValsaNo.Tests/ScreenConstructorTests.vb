@@ -26,6 +26,22 @@ Public Class ScreenConstructorTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Passing through an unticked Default cell keeps the description typed for that company.
+    ''' </summary>
+    <Fact>
+    Public Sub DCFCategoryKeepsARowsDescriptionWhenItsDefaultCellIsPassed()
+        Using frm As New ValsaNo.M_DCF_Category
+            Dim dg As FMerge_DataGridViewEntry = Find(frm, "dgvEntities")
+            dg.Columns.Add(New DataGridViewCheckBoxColumn With {.Name = "Default"})
+            dg.Columns.Add("DCFTranxDesc", "DCFTranxDesc")
+            dg.Rows.Add(False, "Own description")
+            dg.CurrentCell = dg.Rows(0).Cells("Default")
+            dg.CurrentCell = dg.Rows(0).Cells("DCFTranxDesc")
+            Assert.Equal("Own description", dg.Rows(0).Cells("DCFTranxDesc").Value)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SOPLInventoryAdjustmentIsCreatedWithItsControls()
         Using frm As New ValsaNo.M_SOPLInvtAdj
