@@ -256,6 +256,7 @@ Public Class M_InvTranSetup_Disp
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         If gf_CloseForm((mblnDirty)) = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+            Exit Sub
         End If
         mblnDirty = Modified.Clean
         blnDirty = False
