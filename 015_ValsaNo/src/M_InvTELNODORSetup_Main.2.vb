@@ -301,6 +301,7 @@ Partial Public Class M_InvTELNODORSetup_Main
                                 pclsMInvTELNODORSetup.gf_DGVCompute(0, iRow - 1, dgvTranx, dtblTranx, dgvSales, dtblSales, dgvCost, dtblCosts, dgvUnrealProf, dtblUnrealProf, dgvDTA, dtblDTA, cboTaxRateCategory, dgvDisp, dtblDisp)
                             End If
                             frmDisp.Close()
+                            frmDisp.Dispose()
                             frmDisp = Nothing
                         Catch ex As Exception
                             MsgBox(ex.Message)

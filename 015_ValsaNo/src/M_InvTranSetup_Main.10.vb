@@ -40,6 +40,7 @@ Partial Class M_InvTranSetup_Main
                 End If
 
                 .Close()
+                .Dispose()
 
                 strFullyDisp = "No"
                 With dtDispAdjMain
