@@ -29,14 +29,12 @@ Partial Class M_InvTranSetup_Main
             With frmEditAdj
                 .ShowDialog()
 
-                ' The form's dirty state follows the editor's result. An unchanged editor sets it
-                ' back to No.
+                ' A save in the editor marks the form modified. An unchanged editor leaves the
+                ' form's dirty state as it was.
                 If .blnDirty Then
                     mblnDirty = DralaNorBusiness.clsData.Modified.Yes
                     blnSaveGenerateValidate = True
                     pS_invisibleTaxButton()
-                Else
-                    mblnDirty = DralaNorBusiness.clsData.Modified.No
                 End If
 
                 .Close()
