@@ -69,7 +69,7 @@ Partial Class M_InvTranSetup_Main
                 End If
             End With
         Catch ex As System.Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
