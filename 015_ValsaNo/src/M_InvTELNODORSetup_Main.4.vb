@@ -35,6 +35,10 @@ Partial Public Class M_InvTELNODORSetup_Main
                             txtCode.Focus() : iDeleteDirty = 0 : mblnDirty = Modified.Unmodified : blnLoadForm = False
                             ' Moves from iCurRow, which the reset above leaves unchanged, so the
                             ' step is relative to the row that was just saved.
+                            If iCurRow >= dgvSummary.dgvData.Rows.Count - 1 Then
+                                ' On the last row, step back one so the saved row itself is reloaded.
+                                iCurRow = dgvSummary.dgvData.Rows.Count - 2
+                            End If
                             NavigateDown()
                         End If
                     End If

@@ -82,6 +82,10 @@ Partial Public Class M_InvTranSetup_Main
 
                                                 ' iCurRow is not reset here, so the move goes to the
                                                 ' row after the last navigated position.
+                                                If iCurRow >= dgvSummary.dgvData.Rows.Count - 1 Then
+                                                    ' On the last row, step back one so the saved row itself is reloaded.
+                                                    iCurRow = dgvSummary.dgvData.Rows.Count - 2
+                                                End If
                                                 Call NavigateDown()
                                             End If
                                         End If
