@@ -223,6 +223,7 @@ Partial Public Class M_InvTELNODORSetup_Main
         ' The codes are emptied before ps_DisableEnableControl runs, so it takes the new-record
         ' branch and re-enables the panel.
         Me.sFinCode = "" : Me.sFinLinkInvTELNODORSetupCode = "" : ps_DisableEnableControl(True)
+        iDeleteDirty = 0
 
     End Sub
 

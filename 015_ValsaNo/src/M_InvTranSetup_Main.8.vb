@@ -414,6 +414,7 @@ Partial Public Class M_InvTranSetup_Main
         ' Cleared first because ps_DisableEnableControl below treats an empty sFinCode as a new,
         ' editable record.
         sFinCode = ""
+        iDeleteDirty = 0
         ' Lets the radios be set without the change handler prompting or clearing data.
         blnLoadForm = True  'Some edit box involve in this procedure need to skip if not database will clear.
         rbtnInvToPPE.Checked = True
