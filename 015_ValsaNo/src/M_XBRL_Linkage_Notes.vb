@@ -102,14 +102,19 @@ Partial Public Class M_XBRL_Linkage_Notes
     End Sub
 
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
         Try
             ' iCurRow indexes dgvSummary rows, so moving up needs a row above. Any exception is
-            ' reported, and iCurRow changes only after the load finishes, so a failed load keeps
-            ' the old position.
+            ' reported, sFinCode is put back and iCurRow changes only after the load finishes, so
+            ' a failed load keeps the old position.
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_XBRL_LinkageCode").Value
                 bIsLoadForm = True
-                RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    bIsLoadForm = False
+                    Exit Sub
+                End If
                 bIsLoadForm = False
                 ' 1 marks that an existing record is loaded. Clearing to a new entry sets it back
                 ' to 0.
@@ -120,23 +125,32 @@ Partial Public Class M_XBRL_Linkage_Notes
                 iCurRow -= 1
             End If
         Catch ex As Exception
+            sFinCode = sPrevCode
+            bIsLoadForm = False
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
         Try
             ' With 5 rows the last index is 4, so when iCurRow is 4 this does nothing.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_XBRL_LinkageCode").Value
                 bIsLoadForm = True
-                RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    bIsLoadForm = False
+                    Exit Sub
+                End If
                 bIsLoadForm = False
                 iDeleteDirty = 1
                 mblnDirty = clsData.Modified.False
                 iCurRow += 1
             End If
         Catch ex As Exception
+            sFinCode = sPrevCode
+            bIsLoadForm = False
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
@@ -212,10 +226,10 @@ Partial Public Class M_XBRL_Linkage_Notes
         End If
     End Sub
 
-    Private Sub RetrieveFormData()
+    Private Function RetrieveFormData() As Boolean
         With pclsMXBRLLinkageNotes
             ' Loads the record keyed by sFinCode, so callers must set sFinCode before calling.
-            .gf_RetrieveRecord(sFinCode, Me.txtCode, Me.txtDesc, Me.cboObreRixSource, Me.cboTemplate, Me.cboXBRLSet, Me.cboNotesMainCategory, Me.cboNTFSSubCategory, Me.chkDisableXBRLCat, Me.cboXBRLWorksheet, Me.cboXBRLCategory, Me.txtColElementText, Me.cboNTFSMainTransaction, Me.cboNTFSSubTransFrom, Me.cboNTFSSubTransTo, Me.cboXBRLSection, Me.cboXBRLItem, Me.txtElementID, Me.txtElementText, Me.cboNature, Me.chkNotDefaultValueType, Me.cboValueType, Me.dgvCategory, dgvItem)
+            RetrieveFormData = .gf_RetrieveRecord(sFinCode, Me.txtCode, Me.txtDesc, Me.cboObreRixSource, Me.cboTemplate, Me.cboXBRLSet, Me.cboNotesMainCategory, Me.cboNTFSSubCategory, Me.chkDisableXBRLCat, Me.cboXBRLWorksheet, Me.cboXBRLCategory, Me.txtColElementText, Me.cboNTFSMainTransaction, Me.cboNTFSSubTransFrom, Me.cboNTFSSubTransTo, Me.cboXBRLSection, Me.cboXBRLItem, Me.txtElementID, Me.txtElementText, Me.cboNature, Me.chkNotDefaultValueType, Me.cboValueType, Me.dgvCategory, dgvItem)
 
             If chkDisableXBRLCat.Checked = True Then
                 dgvCategory.Enabled = False
@@ -226,7 +240,7 @@ Partial Public Class M_XBRL_Linkage_Notes
             Me.txtCode.Focus()
             Me.tabXBRL.SelectTab("TabLinkage")
         End With
-    End Sub
+    End Function
 
     'We used to if user want to see new data.
     Private Sub TabInfomation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
