@@ -69,7 +69,8 @@ Public Class M_XBRL_Linkage_OCI
                 End If
 
             Catch ex As Exception
-
+                MsgBox(ex.Message)
+                Me.Close()
             End Try
 
         End Sub
@@ -656,6 +657,7 @@ Public Class M_XBRL_Linkage_OCI
                     iCurRow = iCurRow - 1
                 End If
             Catch ex As Exception
+                bIsLoadForm = False
                 gclsError.gf_ErrorHandler(ex)
             End Try
 
@@ -675,6 +677,7 @@ Public Class M_XBRL_Linkage_OCI
                     iCurRow = iCurRow + 1
                 End If
             Catch ex As Exception
+                bIsLoadForm = False
                 gclsError.gf_ErrorHandler(ex)
             End Try
 
