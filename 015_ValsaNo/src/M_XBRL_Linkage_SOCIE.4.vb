@@ -33,8 +33,10 @@ Partial Public Class M_XBRL_Linkage_SOCIE
             End If
         End With
         Exit Sub
-' The handler is empty, so any runtime error leaves the form where it stopped and shows nothing.
+' Any runtime error clears the load flag and is shown.
 ErrHandlerToolbarDown:
+        bIsLoadForm = False
+        gclsError.gf_ErrorHandler(Err.GetException())
     End Sub
     Private Sub tlbBsForm_ToolBarbtnUp_Click() Handles tlbBsForm.ToolBarbtnUp_Click
         On Error GoTo ErrHandlerToolbarUp
@@ -59,6 +61,8 @@ ErrHandlerToolbarDown:
         End With
         Exit Sub
 ErrHandlerToolbarUp:
+        bIsLoadForm = False
+        gclsError.gf_ErrorHandler(Err.GetException())
     End Sub
     Private Sub NavigateUp()
         Try
@@ -80,6 +84,7 @@ ErrHandlerToolbarUp:
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            bIsLoadForm = False
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
@@ -97,6 +102,7 @@ ErrHandlerToolbarUp:
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            bIsLoadForm = False
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
