@@ -131,9 +131,10 @@ Public Class M_XBRL_MainCategory
         With pclsMXBRLMainCategory
             If .gf_ValidateUserSecurities(True) Then
                 If .gf_Validate(ErrorProvider, txtMainCategoryCode, txtDescription, cboXBRLSet, sFinCode, dgvFilter) Then
-                    Call .gf_SaveRecord(sFinCode, txtMainCategoryCode, txtDescription, cboXBRLSet, dgvFilter, Me.Name)
-                    mblnDirty = Modified.Unchanged
-                    Call Close()
+                    If .gf_SaveRecord(sFinCode, txtMainCategoryCode, txtDescription, cboXBRLSet, dgvFilter, Me.Name) Then
+                        mblnDirty = Modified.Unchanged
+                        Call Close()
+                    End If
                 End If
             End If
         End With
