@@ -171,13 +171,18 @@ Public Class M_XBRL_Set
         End With
     End Sub
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
         Try
             ' On the first row, Up does nothing.
             If iCurRow > 0 Then
                 ' iCurRow changes only after the record has loaded, so an exception caught below
                 ' leaves the row index where it was.
                 sFinCode = CType(Me.dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_XBRL_Set_Code").Value, String)
-                RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    ' The load failed and was reported, so the record shown keeps its code.
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = Modified.No
                 iCurRow = iCurRow - 1
             End If
@@ -187,12 +192,16 @@ Public Class M_XBRL_Set
         End Try
     End Sub
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
         Try
             ' On the last row, or when the grid is empty (Count - 1 = -1), Down does nothing.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
 
                 sFinCode = CType(Me.dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_XBRL_Set_Code").Value, String)
-                RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = Modified.No
                 iCurRow = iCurRow + 1
 
@@ -222,10 +231,10 @@ Public Class M_XBRL_Set
         iDeleteDirty = 1
         mblnDirty = Modified.No
     End Sub
-    Private Sub RetrieveFormData()
-        pclsMXBRLSet.gf_RetrieveRecord(sFinCode, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL)
+    Private Function RetrieveFormData() As Boolean
+        Return pclsMXBRLSet.gf_RetrieveRecord(sFinCode, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL)
 
-    End Sub
+    End Function
     Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
 
         ' Index 0 is the summary tab. Going back to it clears the detail fields, the error markers
