@@ -175,13 +175,18 @@ Public Class M_XBRL_ShareItem
         End With
     End Sub
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
         Try
 
             ' Row 0 has no previous row, so the first record stays put.
             If iCurRow > 0 Then
                 ' The cell name must match the summary grid's key column.
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_XBRL_ShareItem_Code").Value
-                RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    ' The load failed and was reported, so the record shown keeps its code.
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 ' Reset after loading, because text the retrieval puts into the controls raises
                 ' DataTextChanged.
                 mblnDirty = Modified.No
@@ -194,13 +199,17 @@ Public Class M_XBRL_ShareItem
         End Try
     End Sub
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
         Try
 
             ' Stops at the last row, e.g. with 5 rows iCurRow can reach 4 at most.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_XBRL_ShareItem_Code").Value
 
-                RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = Modified.No
                 iCurRow += 1
             End If
@@ -230,9 +239,9 @@ Public Class M_XBRL_ShareItem
         iDeleteDirty = 1
         mblnDirty = Modified.No
     End Sub
-    Private Sub RetrieveFormData()
-        pclsMXBRLShareItem.gf_RetrieveRecord(sFinCode, cboXBRLSet, txtElementID)
-    End Sub
+    Private Function RetrieveFormData() As Boolean
+        Return pclsMXBRLShareItem.gf_RetrieveRecord(sFinCode, cboXBRLSet, txtElementID)
+    End Function
 
     Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
         ' Index 0 is the summary tab, so the details are cleared and the grid is reloaded.
