@@ -17,6 +17,11 @@ Public Class Rpt_AdvInterco_Details_UnrealProfit
 
     Private Sub Rpt_AdvInterco_Details_UnrealProfit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
+            ' The view right is checked before setup, so a setup error cannot skip it.
+            If clsData.gf_ValidateAllowViewForm("AdvInterCoRpt", clsData.UserGroupId, True) = False Then
+                Me.Close()
+                Exit Sub
+            End If
             ' The lookups are filled before the saved settings are restored, so the restored
             ' values land on populated controls.
             pclsRptAdvIntercoDetails.gf_IntializeForm(cboFromPeriod, cboEntity, lblFromPeriod, cboType)
@@ -26,11 +31,6 @@ Public Class Rpt_AdvInterco_Details_UnrealProfit
             pclsRptAdvIntercoDetails.gf_IntializeForm(cboLevel)
             clsRptFormSetting.gf_initializeCheckBox(chkSaveUponClosing)
             clsRptFormSetting.FormLoad_PreviousFormSetting(Me, Me.Name, False)
-            ' The view right is checked after setup, so a user without it still sees the form load
-            ' briefly before it closes.
-            If clsData.gf_ValidateAllowViewForm("AdvInterCoRpt", clsData.UserGroupId, True) = False Then
-                Me.Close()
-            End If
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
         End Try
