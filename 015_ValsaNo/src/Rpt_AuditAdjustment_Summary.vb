@@ -105,7 +105,7 @@ Public Class Rpt_AuditAdjustment_Summary
     ''' To Entity and the hidden investing-company box exclude each other. Typing in one clears the
     ''' other and disables it.
     ''' </summary>
-    Private Sub cboEntity_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboToEntity.TextChanged, cboFromPeriod.TextChanged
+    Private Sub cboEntity_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboToEntity.TextChanged, cboFromEntity.TextChanged
         ErrorProvider.Clear()
         ' Any non-empty text, even whitespace, clears the other box. The enable check below trims,
         ' so whitespace-only text still leaves the other box enabled.
