@@ -641,6 +641,7 @@ Public Class M_XBRL_Linkage_OCI
 
 #Region "General Procedure"
         Private Sub NavigateUp()
+            Dim sPrevCode As String = sFinCode
             Try
 
                 ' No-op on the first row. For example, iCurRow 3 loads row 2 and then sets iCurRow
@@ -648,7 +649,11 @@ Public Class M_XBRL_Linkage_OCI
                 If iCurRow > 0 Then
                     sFinCode = CStr(Me.dgvSummary.dgvData.Rows.Item(iCurRow - 1).Cells.Item("Fin_XBRL_LinkageCode").Value)
                     bIsLoadForm = True
-                    Call RetrieveFormData()
+                    If Not RetrieveFormData() Then
+                        sFinCode = sPrevCode
+                        bIsLoadForm = False
+                        Exit Sub
+                    End If
                     bIsLoadForm = False
                     iDeleteDirty = 1
                     mblnDirty = 0
@@ -657,6 +662,7 @@ Public Class M_XBRL_Linkage_OCI
                     iCurRow = iCurRow - 1
                 End If
             Catch ex As Exception
+                sFinCode = sPrevCode
                 bIsLoadForm = False
                 gclsError.gf_ErrorHandler(ex)
             End Try
@@ -664,19 +670,25 @@ Public Class M_XBRL_Linkage_OCI
         End Sub
 
         Private Sub NavigateDown()
+            Dim sPrevCode As String = sFinCode
             Try
 
                 ' Stops at the last row. With 5 rows, iCurRow 4 does not move.
                 If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                     sFinCode = CStr(dgvSummary.dgvData.Rows.Item(iCurRow + 1).Cells.Item("Fin_XBRL_LinkageCode").Value)
                     bIsLoadForm = True
-                    Call RetrieveFormData()
+                    If Not RetrieveFormData() Then
+                        sFinCode = sPrevCode
+                        bIsLoadForm = False
+                        Exit Sub
+                    End If
                     bIsLoadForm = False
                     iDeleteDirty = 1
                     mblnDirty = 0
                     iCurRow = iCurRow + 1
                 End If
             Catch ex As Exception
+                sFinCode = sPrevCode
                 bIsLoadForm = False
                 gclsError.gf_ErrorHandler(ex)
             End Try
@@ -722,11 +734,11 @@ Public Class M_XBRL_Linkage_OCI
         ''' bIsLoadForm True around this call so the entity grid is not rebuilt over the loaded
         ''' data.
         ''' </summary>
-        Private Sub RetrieveFormData()
-            pclsMXBRLLinkageOCI.gf_RetrieveRecord(sFinCode, txtCode, txtDesc, cboObreRixSource, cboTransType, cboXBRLSet, cboOCIMainTransaction, cboOCISubTransFrom, cboOCISubTransTo, cboXBRLSection, cboXBRLItem, txtElementID, txtElementText, cboNature, chkNotDefaultValueType, cboValueType, dgvItem)
+        Private Function RetrieveFormData() As Boolean
+            RetrieveFormData = pclsMXBRLLinkageOCI.gf_RetrieveRecord(sFinCode, txtCode, txtDesc, cboObreRixSource, cboTransType, cboXBRLSet, cboOCIMainTransaction, cboOCISubTransFrom, cboOCISubTransTo, cboXBRLSection, cboXBRLItem, txtElementID, txtElementText, cboNature, chkNotDefaultValueType, cboValueType, dgvItem)
             Me.txtCode.Focus()
             Me.tabXBRL.SelectTab("TabLinkage")
-        End Sub
+        End Function
 
         Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
 

@@ -65,12 +65,17 @@ ErrHandlerToolbarUp:
         gclsError.gf_ErrorHandler(Err.GetException())
     End Sub
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
         Try
             ' On the first row, Up does nothing.
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_XBRL_LinkageCode").Value
                 bIsLoadForm = True
-                RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    bIsLoadForm = False
+                    Exit Sub
+                End If
                 bIsLoadForm = False
                 ' iDeleteDirty is 1 while a saved record is loaded. The form resets set it back to
                 ' 0.
@@ -84,24 +89,31 @@ ErrHandlerToolbarUp:
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            sFinCode = sPrevCode
             bIsLoadForm = False
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
         Try
             ' With 5 rows the last index is 4, so at row 4 nothing happens. With an empty grid the
             ' bound is -1 and nothing moves.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_XBRL_LinkageCode").Value
                 bIsLoadForm = True
-                RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    bIsLoadForm = False
+                    Exit Sub
+                End If
                 bIsLoadForm = False
                 iDeleteDirty = 1
                 mblnDirty = FMergeBusiness.clsData.Modified.No
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            sFinCode = sPrevCode
             bIsLoadForm = False
             gclsError.gf_ErrorHandler(ex)
         End Try
@@ -141,13 +153,13 @@ ErrHandlerToolbarUp:
             End If
         End If
     End Sub
-    Private Sub RetrieveFormData()
+    Private Function RetrieveFormData() As Boolean
         With pclsMXBRLLinkageSOCIE
-            .gf_RetrieveRecord(sFinCode, txtCode, txtDesc, cboObreRixSource, cboTransType, cboXBRLSet, cboSOCIEMainCategory, cboSOCIESubCategory, cboXBRLWorksheet, cboXBRLCategory, txtColElementText, cboSOCIEMainTransaction, cboSOCIESubTransFrom, cboSOCIESubTransTo, cboXBRLSection, cboXBRLItem, txtElementID, txtElementText, cboNature, chkNotDefaultValueType, cboValueType, dgvCategory, dgvItem)
+            RetrieveFormData = .gf_RetrieveRecord(sFinCode, txtCode, txtDesc, cboObreRixSource, cboTransType, cboXBRLSet, cboSOCIEMainCategory, cboSOCIESubCategory, cboXBRLWorksheet, cboXBRLCategory, txtColElementText, cboSOCIEMainTransaction, cboSOCIESubTransFrom, cboSOCIESubTransTo, cboXBRLSection, cboXBRLItem, txtElementID, txtElementText, cboNature, chkNotDefaultValueType, cboValueType, dgvCategory, dgvItem)
             txtCode.Focus()
             tabXBRL.SelectTab("TabLinkage")
         End With
-    End Sub
+    End Function
 
     Private Sub TabInfomation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
         Dim pclsMXBRLLinkageSCSE As clsMXBRLLinkageSOCIE

@@ -221,11 +221,15 @@ Public Class M_XBRL_MainCategory
         End With
     End Sub
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
         Try
             ' Stops at row 0, so the first record never steps to index -1.
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_XBRL_MainCat_Code").Value
-                Call RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 ' Filling the controls fires DataTextChanged and cboXBRLSet_TextChanged, which
                 ' mark the form Changed. The flag must be reset after the retrieve, or an
                 ' untouched record would ask to save.
@@ -235,20 +239,26 @@ Public Class M_XBRL_MainCategory
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            sFinCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
         Try
             ' Stops at the last row. With 5 rows, index 4 is the last, so 4 < 4 fails and nothing
             ' moves.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_XBRL_MainCat_Code").Value
-                Call RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = Modified.Unchanged
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            sFinCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
@@ -258,13 +268,13 @@ Public Class M_XBRL_MainCategory
         mblnDirty = Modified.Changed
         ErrorProvider.Clear()
     End Sub
-    Private Sub RetrieveFormData()
-        Call pclsMXBRLMainCategory.gf_RetrieveRecord(sFinCode, txtMainCategoryCode, txtDescription, cboXBRLSet, dgvFilter)
+    Private Function RetrieveFormData() As Boolean
+        RetrieveFormData = pclsMXBRLMainCategory.gf_RetrieveRecord(sFinCode, txtMainCategoryCode, txtDescription, cboXBRLSet, dgvFilter)
         ' A retrieved record always has its filter grid enabled, whatever the set text fires.
         dgvFilter.Enabled = True
 
         txtMainCategoryCode.Focus()
-    End Sub
+    End Function
     ''' <summary>
     ''' Index 0 is the summary tab. Returning there clears the form and the record key.
     ''' </summary>

@@ -280,31 +280,41 @@ Public Class M_XBRL_Section
 
 #Region "Form Module Procedures"
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
         Try
             ' At the first row nothing happens. Any error while loading the row is reported, and
             ' iCurRow is then left unchanged.
             If iCurRow > 0 Then
                 sFinCode = CType(dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_XBRL_Section_Code").Value, String)
-                Call RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 ' Reset after RetrieveFormData because loading the controls sets mblnDirty to Yes.
                 mblnDirty = Modified.No
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            sFinCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
         Try
             ' The last valid index is Count - 1. For example, with 5 rows, moving down stops at
             ' index 4.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinCode = CType(dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_XBRL_Section_Code").Value, String)
-                Call RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = Modified.No
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            sFinCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
@@ -313,15 +323,15 @@ Public Class M_XBRL_Section
         mblnDirty = Modified.Yes
         ErrorProvider.Clear()
     End Sub
-    Private Sub RetrieveFormData()
+    Private Function RetrieveFormData() As Boolean
         With pclsMXBRLSection
-            Call .gf_RetrieveRecord(sFinCode, txtSectionCode, txtDescription, cboXBRLSet, dgvFilter)
+            RetrieveFormData = .gf_RetrieveRecord(sFinCode, txtSectionCode, txtDescription, cboXBRLSet, dgvFilter)
             ' A loaded record always has its filter grid editable, whatever the set box held
             ' before.
             dgvFilter.Enabled = True
             txtSectionCode.Focus()
         End With
-    End Sub
+    End Function
 
     Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
         ' Index 0 is the summary tab. Choosing it discards the details and resets the key and both

@@ -225,12 +225,16 @@ Public Class M_XBRL_SubCategory
     End Sub
 
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
         Try
             ' iCurRow moves only after RetrieveFormData returns, so a failed read leaves the
             ' position where it was.
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_XBRL_SubCat_Code").Value
-                RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 ' Filling the fields fires the TextChanged handlers, so the dirty flag is reset
                 ' after the read and not before.
                 mblnDirty = Modified.No
@@ -242,12 +246,16 @@ Public Class M_XBRL_SubCategory
     End Sub
 
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
         Try
             ' The last row is Count - 1, so Down does nothing there; on an empty grid Count - 1 is
             ' -1 and nothing is read.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_XBRL_SubCat_Code").Value
-                RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = Modified.No
                 iCurRow = iCurRow + 1
             End If
@@ -287,11 +295,11 @@ Public Class M_XBRL_SubCategory
         mblnDirty = Modified.No
     End Sub
 
-    Private Sub RetrieveFormData()
+    Private Function RetrieveFormData() As Boolean
 
-        pclsMXBRLSubCategory.gf_RetrieveRecord(sFinCode, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal)
+        Return pclsMXBRLSubCategory.gf_RetrieveRecord(sFinCode, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal)
 
-    End Sub
+    End Function
 
     Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
         If tabInfomation.SelectedIndex = 0 Then
