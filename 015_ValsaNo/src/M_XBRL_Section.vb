@@ -178,10 +178,11 @@ Public Class M_XBRL_Section
                 ' If validation fails, nothing is saved and the form stays open with the errors
                 ' shown.
                 If .gf_Validate(ErrorProvider, txtSectionCode, txtDescription, cboXBRLSet, sFinCode, dgvFilter) Then
-                    .gf_SaveRecord(sFinCode, txtSectionCode, txtDescription, cboXBRLSet, dgvFilter, Me.Name)
-                    ' Set Not modified, because no change has been made yet
-                    mblnDirty = Modified.No
-                    Me.Close()
+                    If .gf_SaveRecord(sFinCode, txtSectionCode, txtDescription, cboXBRLSet, dgvFilter, Me.Name) Then
+                        ' Set Not modified, because no change has been made yet
+                        mblnDirty = Modified.No
+                        Me.Close()
+                    End If
                 End If
             End If
         End With
