@@ -36,7 +36,8 @@ Partial Public Class M_XBRL_Linkage_Notes
                 Me.Close()
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
+            Me.Close()
         End Try
     End Sub
 
