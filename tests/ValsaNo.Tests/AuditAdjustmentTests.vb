@@ -20,4 +20,20 @@ Public Class AuditAdjustmentTests
         Assert.Equal("Journal number cannot contain space.", objError.GetError(txtJournalNo))
     End Sub
 
+    ''' <summary>
+    ''' The summary report marks an empty From Entity on Process; typing an entity clears the mark.
+    ''' </summary>
+    <Fact>
+    Public Sub SummaryReportClearsTheFromEntityMarkWhenAnEntityIsTyped()
+        Using frm As New ValsaNo.Rpt_AuditAdjustment_Summary
+            Dim cboFromEntity As FMerge_LookUp = frm.Controls.Find("cboFromEntity", True)(0)
+            Dim ep As ErrorProvider = frm.GetType().GetField("ErrorProvider", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm)
+            frm.GetType().GetMethod("ProcessClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, Nothing)
+            Assert.NotEqual("", ep.GetError(cboFromEntity))
+
+            cboFromEntity.Text = "E01"
+            Assert.Equal("", ep.GetError(cboFromEntity))
+        End Using
+    End Sub
+
 End Class
