@@ -110,4 +110,25 @@ Public Class ScreenConstructorTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Up to a record that cannot be loaded keeps the code and row of the record shown, so a later
+    ''' save or delete does not reach the other one.
+    ''' </summary>
+    <Fact>
+    Public Sub XBRLSetKeepsTheShownRecordWhenThePreviousOneFailsToLoad()
+        Using New MessageBoxCloser
+            Using frm As New ValsaNo.M_XBRL_Set
+                Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+                frm.dgvSummary.dgvData.Columns.Add("Fin_XBRL_Set_Code", "Code")
+                frm.dgvSummary.dgvData.Rows.Add("1")
+                frm.dgvSummary.dgvData.Rows.Add("2")
+                frm.GetType().GetField("iCurRow", flags).SetValue(frm, 1)
+                frm.GetType().GetField("sFinCode", flags).SetValue(frm, "2")
+                frm.GetType().GetMethod("NavigateUp", flags).Invoke(frm, Nothing)
+                Assert.Equal("2", frm.GetType().GetField("sFinCode", flags).GetValue(frm))
+                Assert.Equal(1, frm.GetType().GetField("iCurRow", flags).GetValue(frm))
+            End Using
+        End Using
+    End Sub
+
 End Class
