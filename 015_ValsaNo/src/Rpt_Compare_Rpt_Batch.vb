@@ -231,7 +231,7 @@ Public Class Rpt_Compare_Rpt_Batch
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -251,7 +251,7 @@ Public Class Rpt_Compare_Rpt_Batch
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -359,7 +359,7 @@ Public Class Rpt_Compare_Rpt_Batch
                         lngMessage = gf_NavigateRecord(mblnDirty)
 
                         If lngMessage = MsgBoxResult.Yes Then
-                            If pclsTrxCompareBatchCommon.gf_ValidateUserSecurities(True, "CompareModuleTranx") = True Then
+                            If pclsTrxCompareBatchCommon.gf_ValidateUserSecurities(True, "CompareModuleRpt") = True Then
                                 If .gf_Validate(objError, dgvDetails, cboBatch, cboPeriod, dgvVersion, txtImportLocation, "Save") = True Then
                                     If .gf_SaveRecord(dgvDetails, sBatchName, txtImportLocation, Me.Name, dgvVersion, chkHideCOAAmt, chkHideVar, chkHideNetVar) = True Then
                                         cboBatch.Text = BatchName
