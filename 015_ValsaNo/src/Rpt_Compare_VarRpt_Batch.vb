@@ -240,7 +240,7 @@ Public Class Rpt_Compare_VarRpt_Batch
 
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -263,7 +263,7 @@ Public Class Rpt_Compare_VarRpt_Batch
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -390,7 +390,7 @@ Public Class Rpt_Compare_VarRpt_Batch
                         If lngMessage = MsgBoxResult.Yes Then
 
                             'SAVE
-                            If pclsTrxCompareBatchCommon.gf_ValidateUserSecurities(True, "CompareModuleTranx") = True Then
+                            If pclsTrxCompareBatchCommon.gf_ValidateUserSecurities(True, "CompareModuleRpt") = True Then
                                 If .gf_Validate(objError, dgvDetails, cboBatch, cboPeriod, cboVersion, txtImportLocation, "Save") = True Then
 
                                     If .gf_SaveRecord(dgvDetails, sBatchName, txtImportLocation, Me.Name, cboVersion, chkHideCOAAmt, chkHideVar, chkHideNetVar) = True Then
