@@ -264,7 +264,7 @@ Public Class Rpt_CF_W_Recon_ErrorTrack_Tool
             chkAllSubCat.Enabled = False
         Else
             cboMainCategory.Enabled = True
-            cboSubCategory.Enabled = True
+            cboSubCategory.Enabled = cboMainCategory.Text.Trim <> ""
             chkAllSubCat.Enabled = True
         End If
 
