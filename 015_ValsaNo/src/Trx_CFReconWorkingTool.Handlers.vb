@@ -350,7 +350,7 @@ Partial Public Class Trx_CFReconWorkingTool
                 .Show()
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -368,7 +368,7 @@ Partial Public Class Trx_CFReconWorkingTool
             Dim objType As Type = [Assembly].Load(AssName).GetType("ObreRix.Trx_CashFlow_Template", True, True)
             clsData.ShowForm(CType(Activator.CreateInstance(objType), Form))
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region
@@ -411,7 +411,7 @@ Partial Public Class Trx_CFReconWorkingTool
                 .Show()
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

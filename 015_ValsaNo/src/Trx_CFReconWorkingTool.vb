@@ -101,7 +101,7 @@ Partial Public Class Trx_CFReconWorkingTool
                 frm.ShowDialog()
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
