@@ -273,7 +273,7 @@ Public Class clsRptCompareRptBatch : Inherits clsData
             Return gf_Validate
         Catch ex As Exception
             'Error handling class    
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex)
             Return False
         End Try
     End Function

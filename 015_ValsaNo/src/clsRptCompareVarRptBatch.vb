@@ -150,7 +150,7 @@ Public Class clsRptCompareVarRptBatch
             End If
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex)
             gf_Validate = False
         End Try
     End Function
