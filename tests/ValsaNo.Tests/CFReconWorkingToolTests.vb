@@ -59,4 +59,21 @@ Public Class CFReconWorkingToolTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ErrorTrackToolKeepsAllSubCategoriesApartFromTheCategoryAndVarianceFilters()
+        Using frm As New ValsaNo.Rpt_CF_W_Recon_ErrorTrack_Tool
+            Dim chkAllSubCat As CheckBox = frm.Controls.Find("chkAllSubCat", True)(0)
+            Dim chkEntityVariance As CheckBox = frm.Controls.Find("chkEntityVariance", True)(0)
+            frm.Controls.Find("cboEntity", True)(0).Text = "Entity A"
+            chkAllSubCat.Checked = True
+            ' Choosing a group clears the entity box.
+            frm.Controls.Find("cboGroup", True)(0).Text = "Group A"
+            Assert.False(chkEntityVariance.Enabled)
+
+            chkAllSubCat.Checked = False
+            Assert.True(chkEntityVariance.Enabled)
+            Assert.False(frm.Controls.Find("cboSubCategory", True)(0).Enabled)
+        End Using
+    End Sub
+
 End Class
