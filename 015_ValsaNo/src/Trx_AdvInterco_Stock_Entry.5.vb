@@ -173,9 +173,7 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
 
             ''8Jan Control the process will proceed only when user click ok after select the file path
             If pclsTrxAdvIntercoStockEntry.gf_ValidateBatchProcessUserSecurities Then
-                FolderBrowserDialog.ShowDialog(Me)
-
-                If FolderBrowserDialog.SelectedPath > "" Then
+                If FolderBrowserDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
 
                     sFilePath = FolderBrowserDialog.SelectedPath
                     ldlgDiaResult = gclsError.gf_ErrorHandler("Do you want to export?", MessageBoxButtons.OKCancel, MessageBoxIcon.Information, True)
