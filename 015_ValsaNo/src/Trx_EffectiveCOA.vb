@@ -230,8 +230,7 @@ Public Class Trx_EffectiveCOA
                     thdProgress.IsBackground = True
                     thdProgress.Start()
 
-                    FolderBrowserDialog.ShowDialog(Me)
-                    If FolderBrowserDialog.SelectedPath > "" Then
+                    If FolderBrowserDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
 
 
                         sEntity = FolderBrowserDialog.SelectedPath
