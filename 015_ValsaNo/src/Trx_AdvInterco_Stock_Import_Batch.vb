@@ -253,6 +253,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -272,6 +273,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
