@@ -233,12 +233,13 @@ Public Class Trx_AdvInterco_Stock_SubGroup_Batch
                 If .gf_ValidateUserSecurities(True) = True Then
                     If .gf_Validate(objError, Me.dgvDetails, Me.cboBatch, Me.cboPeriod, True, Nothing, Nothing, Me.cboImportOption, Me.txtImportLocation, "Save") = True Then
                         ' The form closes only when the rights check, validation and save all
-                        ' return True. An exception is discarded and leaves the form open.
+                        ' return True. An exception is reported and leaves the form open.
                         If .gf_SaveRecord(dgvDetails, cboBatch.Text, Me.txtImportLocation, Me.Name, True, Nothing, Me.cboImportOption) = True Then Me.Close()
                     End If
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
 
@@ -260,7 +261,7 @@ Public Class Trx_AdvInterco_Stock_SubGroup_Batch
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
