@@ -382,11 +382,13 @@ Partial Public Class Trx_AuditAdjustment
                         Application.DoEvents()
                         SplashFrom.LoadingCircle1.Active = False
                         Application.DoEvents()
-                        mblnDirty = clsData.Modified.Unmodified
                     End If
                 End If
             End With
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -581,7 +583,6 @@ Partial Public Class Trx_AuditAdjustment
             iDeleteDirty = 0
         Else
             Me.cboEntity.Focus()
-            mblnDirty = clsData.Modified.Unmodified
         End If
     End Sub
 
@@ -726,6 +727,7 @@ Partial Public Class Trx_AuditAdjustment
             'to update total debit and credit
             pclsJournalEntry.gf_TotalDebitCredit(Me.dgvDetails, Me.txtTotalDebit, Me.txtTotalCredit, Me.txtDiff)
 
+            gf_LoadWizardResult = True
             Exit Function
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
