@@ -493,7 +493,6 @@ Public Class Trx_AuditAdjustment_Template
             End With
         Else
             txtCode.Focus()
-            mblnDirty = False
         End If
 
     End Sub
