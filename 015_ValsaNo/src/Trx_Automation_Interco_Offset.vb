@@ -264,7 +264,7 @@ Public Class Trx_Automation_Interco_Offset
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -287,7 +287,7 @@ Public Class Trx_Automation_Interco_Offset
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -315,7 +315,7 @@ Public Class Trx_Automation_Interco_Offset
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -388,6 +388,8 @@ Public Class Trx_Automation_Interco_Offset
                         If .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, Me.Name, False, cboExportOption, cboImportOption, blnRetrieveSuccess, chkShowAll, True) Then
                             If blnCopy = False Then
                                 blnRetrieve = True
+                            Else
+                                blnSaveSuccess = True
                             End If
                         Else
                             blnRetrieve = False
