@@ -109,7 +109,7 @@ Public Class Rpt_BatchNTFS_RptStatus
                 Else
                     If .gf_RetrieveRecord(Me.dgvDetails, Me.txtImportLocation, Me.txtFileName, Me.chkDefaultName, _
                         Me.cboBatch, Me.ChkAll, Me.chkAllowReimport, blnVisibleChk, Me.chkShowAll, True) = True Then
-                        If blnCopy = False Then blnEnabled = True
+                        If blnCopy = False Then blnEnabled = True Else blnRetrieve = True
                     Else
                         blnEnabled = False
                     End If

@@ -441,6 +441,8 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
                             If pclsTrxNTFSV2SubGroupImportBatch.gf_RetrieveRecord(Me.dgvDetails, Me.cboBatch, Me.txtImportLocation, Me.ChkAll, Me.Name, blnClearForm, Me.chkShowAll, True) Then
                                 If Not blnCopy Then
                                     blnExcludeCurrentBatch = True
+                                Else
+                                    blnRetrieve = True
                                 End If
                             Else
                                 blnExcludeCurrentBatch = False

@@ -207,6 +207,8 @@ Public Class W_BatchNTFS_Tranx
                                                          chkTemplatePlan, chkShowHiddenDesc, cboExportFormula, blnAllowToGetRecord, chkShowAll, True) = True Then
                         If Not blnCopy Then
                             bAllowNavigate = True
+                        Else
+                            bAllowLoad = True
                         End If
                     Else
                         bAllowNavigate = False

@@ -151,7 +151,7 @@ Public Class Trx_BatchImportTB_Budget
                         End If
                     Else
                         If .gf_RetrieveRecord(Me.dgvDetails, Me.txtImportLocation, Me.cboBatch, Me.cboPlan, Me.cboPeriod, Me.lblPeriod, Me.chkMultiplePeriod, Me.rbtnYTD, Me.rbtnCM, Me.ChkAll, blnNotModified, True) = True Then
-                            If blnCopy = False Then blnDirty = True
+                            If blnCopy = False Then blnDirty = True Else blnNeedSave = True
                         Else
                             blnDirty = False
                         End If

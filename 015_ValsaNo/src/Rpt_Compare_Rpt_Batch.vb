@@ -342,6 +342,8 @@ Public Class Rpt_Compare_Rpt_Batch
                         If .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, Me.Name, dgvVersion, chkHideCOAAmt, chkHideNetVar, chkHideNetVar, SaveBatchName, chkShowAll, True) = True Then
                             If blnCopy = False Then
                                 BatchNameErase = True
+                            Else
+                                SaveRecord = True
                             End If
                         Else
                             BatchNameErase = False

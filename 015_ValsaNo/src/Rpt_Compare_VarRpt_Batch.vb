@@ -369,6 +369,8 @@ Public Class Rpt_Compare_VarRpt_Batch
                         If .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, Me.Name, cboVersion, chkHideCOAAmt, chkHideVar, chkHideNetVar, blnRetrieve, chkShowAll, True) = True Then
                             If blnCopy = False Then
                                 blnSaved = True
+                            Else
+                                blnReload = True
                             End If
                         Else
                             blnSaved = False

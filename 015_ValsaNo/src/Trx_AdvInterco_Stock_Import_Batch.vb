@@ -360,6 +360,8 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                         If .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, Me.Name, False, cboExportOption, cboImportOption, blnUnchanged, chkShowAll, True) Then
                             If blnCopy = False Then
                                 blnCont = True
+                            Else
+                                blnContinue = True
                             End If
                         Else
                             blnCont = False

@@ -353,10 +353,10 @@ Public Class Trx_AdvInterco_Stock_SubGroup_Batch
                     End If
                 Else
                     ' No batch has been loaded yet. The user is asked only when the typed name
-                    ' already exists and copy mode is off. Otherwise neither flag is set and the
-                    ' text is kept as a new name.
+                    ' already exists and copy mode is off. In copy mode an existing name goes on to
+                    ' the check below, which refuses it; a new name is kept.
                     If .gf_RetrieveRecord(Me.dgvDetails, Me.cboBatch, Me.txtImportLocation, Me.ChkAll, Me.Name, True, Nothing, Me.cboImportOption, blnSuccessRetrieve, Me.chkShowAll, True) Then
-                        If Not blnCopy Then blnRetrieve = True
+                        If Not blnCopy Then blnRetrieve = True Else pblnReturn = True
                     Else
                         blnRetrieve = False
                     End If

@@ -264,7 +264,7 @@ Public Class Trx_BatchImportMapping
 
                 Else
                     If .gf_RetrieveRecord(dgvDetails, txtImportLocation, cboBatch, blnRetrieve, chkIncludeSegment, True) Then
-                        If Not blnCopy Then blnTempValid = True
+                        If Not blnCopy Then blnTempValid = True Else blnValid = True
                     Else
                         blnTempValid = False
                     End If

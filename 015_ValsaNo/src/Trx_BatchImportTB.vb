@@ -121,8 +121,9 @@ Public Class Trx_BatchImportTB
                     Else
                         ' There is no previous batch name here but edits are pending, so a prompt
                         ' is raised only when the typed name is found and no copy is in progress.
+                        ' A copy goes on to the check below, which refuses a found name.
                         If .gf_RetrieveRecord(dgvDetails, txtImportLocation, cboBatch, rbtnExcelFile, rbtnTBRawData, rbtnSubGroup, Me.Name, False, ChkAll, blnBatchDirty, True) = True Then
-                            If blnCopy = False Then blnNavigate = True
+                            If blnCopy = False Then blnNavigate = True Else blnOK = True
                         Else
                             blnNavigate = False
                         End If

@@ -385,6 +385,8 @@ Public Class Trx_Compare_COA_Batch
                         If .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, Me.Name, cboVersion, blnRetail, chkShowAll, True) = True Then
                             If blnCopy = False Then
                                 blnAllowSwitch = True
+                            Else
+                                blnContinue = True
                             End If
                         Else
                             blnAllowSwitch = False

@@ -452,6 +452,8 @@ Public Class Trx_Compare_Expected_Batch
                                         ChkAll, Me.Name, cboVersion, blnMessage, chkShowAll, True) = True Then
                             If blnCopy = False Then
                                 blnMessageN = True
+                            Else
+                                blnMessageY = True
                             End If
                         Else
                             blnMessageN = False

@@ -364,6 +364,8 @@ Public Class Trx_Interco_Offset_SubGroup_Batch
                     ElseIf .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, Me.Name, True, , cboImportOption, blnAccessed, chkShowAll, True) Then
                         If Not blnCopy Then
                             blnChanged = True
+                        Else
+                            blnLoaded = True
                         End If
                     Else
                         blnChanged = False

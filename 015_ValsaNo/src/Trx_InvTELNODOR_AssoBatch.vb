@@ -148,7 +148,7 @@ Public Class Trx_InvTELNODOR_AssoBatch
                         End If
                     Else
                         If pclsTrxInvTELNODORBatch.gf_RetrieveRecord(dgvDetails, cboBatch, ChkAll, txtDefaultAggregate, txtDefaultRemark, cboMIBS, cboMIPL, cboPeriod, Me.Name, blnError, chkShowAll, True) Then
-                            If blnCopy = False Then blnLoadDefault = True
+                            If blnCopy = False Then blnLoadDefault = True Else blnSaveInc = True
                         Else
                             blnLoadDefault = False
                         End If

@@ -150,6 +150,8 @@ Public Class Trx_InvTELNODOR_Batch
                         If pclsTrxInvTELNODORBatch.gf_RetrieveRecord(dgvDetails, cboBatch, ChkAll, txtDefaultAggregate, txtDefaultRemark, cboMIBS, cboMIPL, cboPeriod, Me.Name, blnNoData, chkShowAll, True) Then
                             If blnCopy = False Then
                                 blnRetrieve = True
+                            Else
+                                blnSave = True
                             End If
                         Else
                             blnRetrieve = False

@@ -379,6 +379,8 @@ Public Class Trx_RJE_SpecifyBal_Batch
                     If .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, chkDoNotValidateSpecifyBal, blnExistAttachment, chkShowAll, True) = True Then
                         If blnCopy = False Then
                             blnRetrieveNewBatch = True
+                        Else
+                            blnBatchChange = True
                         End If
                     Else
                         blnRetrieveNewBatch = False

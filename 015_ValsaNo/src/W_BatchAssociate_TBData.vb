@@ -165,6 +165,8 @@ Public Class W_BatchAssociate_TBData
                         If .gf_RetrieveRecord(dgvDetails, txtImportLocation, cboBatch, ChkAll, blnCheckOperation, chkShowAll, True) Then
                             If blnCopy = False Then
                                 blnExist = True
+                            Else
+                                blnCheck = True
                             End If
                         Else
                             blnExist = False

@@ -550,6 +550,8 @@ Public Class W_BatchMIForeignExchangeReserve
                         If .gf_RetrieveRecord(Me.dgvDetails, Me.cboBatch, Me.cboPeriod, Me.chkrestrict, Me.txtAggregate, Me.ChkAll, blnSearch, Me.chkShowAll, True) = True Then
                             If blnCopy = False Then
                                 blnRetrieve = True
+                            Else
+                                blnResponse = True
                             End If
                         Else
                             blnRetrieve = False

@@ -510,11 +510,13 @@ Public Class W_BatchMinorityInterestShareofProfit
                             blnExist = True
                         End If
                     Else
-                        ' No batch was loaded yet. The unsaved rows are kept without prompting,
-                        ' and blnExist stays False, so no load is attempted.
+                        ' No batch was loaded yet. A found name prompts to save, or in a copy goes
+                        ' on to the check below, which refuses it. A new name keeps the unsaved rows.
                         If .gf_RetrieveRecord(Me.dgvDetails, Me.cboBatch, Me.cboPeriod, Me.chkrestrict, Me.txtAggregate, Me.ChkAll, blnRetrieve, Me.chkShowAll, True) = True Then
                             If blnCopy = False Then
                                 blnRet = True
+                            Else
+                                blnExist = True
                             End If
                         Else
                             blnRet = False

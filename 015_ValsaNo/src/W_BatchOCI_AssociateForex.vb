@@ -127,11 +127,13 @@ Public Class W_BatchOCI_AssociateForex
                         End If
                     Else
                         ' The rows have no name yet. A prompt is needed only if the typed name
-                        ' already exists and this is not a copy. Otherwise the rows simply take
-                        ' the new name.
+                        ' already exists and this is not a copy. A copy goes on to the check below,
+                        ' which refuses an existing name; otherwise the rows take the new name.
                         If .gf_RetrieveRecord(Me.dgvDetails, Me.cboBatch, Me.txtAggregate, Me.ChkAll, blnUserChoose, Me.chkShowAll, True) Then
                             If blnCopy = False Then
                                 blnExist = True
+                            Else
+                                blnContinue = True
                             End If
                         Else
                             blnExist = False

@@ -591,6 +591,8 @@ Public Class W_Batch_AdvIntercoAsso_UnrealProfit_ErrT
                         If .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, blnLoadTrans, chkShowAll, True) Then
                             If blnCopy = False Then
                                 blnSaved = True
+                            Else
+                                blnCancel = True
                             End If
                         Else
                             blnSaved = False

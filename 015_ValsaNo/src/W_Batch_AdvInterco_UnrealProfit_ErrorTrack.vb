@@ -673,6 +673,8 @@ Public Class W_Batch_AdvInterco_UnrealProfit_ErrorTrack
                         If .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, blnExist, chkShowAll, True) Then
                             If Not blnCopy Then
                                 blnQuery = True
+                            Else
+                                blnRetrieve = True
                             End If
                         Else
                             blnQuery = False

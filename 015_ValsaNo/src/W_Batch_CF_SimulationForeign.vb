@@ -555,6 +555,8 @@ Public Class W_Batch_CF_SimulationForeign
                                                , cboMethod, cboLevel, chkExcludeErrorTrackingWS, blnDialogResult, chkShowAll, True) = True Then
                     If blnCopy = False Then
                         blnLoadDont = True
+                    Else
+                        blnLoadData = True
                     End If
                 Else
                     blnLoadDont = False

@@ -539,6 +539,8 @@ Public Class W_Batch_CashFlow_Extra
 
                     If Not blnCopy Then
                         blnError = True
+                    Else
+                        blnToSaveChanges = True
                     End If
 
                 Else

@@ -549,6 +549,8 @@ Public Class W_Batch_CashFlow_Simulation
                                Me.chkIntercoCF7, Me.chkIntercoCF8, Me.chkIntercoCF9, Me.chkExcludeAll, Me.ChkAll, Me.chkHideVariance, Me.chkHideSubEntityNoData, Me.cboMethod, Me.cboLevel, Me.chkExcludeErrorTrackingWS, blnSuccess, Me.chkShowAll, True) = True Then
                                 If blnCopy = False Then
                                     blnTranx = True
+                                Else
+                                    blnExist = True
                                 End If
                             Else
                                 blnTranx = False

@@ -565,6 +565,8 @@ Public Class W_Batch_Forex_Movement
                     If .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, blnSecurity, chkShowAll, True) = True Then
                         If blnCopy = False Then
                             mblnDirtyX = True
+                        Else
+                            blnNavigateSuccess = True
                         End If
 
                     Else

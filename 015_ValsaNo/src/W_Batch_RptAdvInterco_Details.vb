@@ -564,6 +564,8 @@ Public Class W_Batch_RptAdvInterco_Details
                             If blnCopy = False Then
                                 'not edit mode
                                 blnNavigate = True
+                            Else
+                                blnNext = True
                             End If
                         Else
                             blnNavigate = False

@@ -196,6 +196,8 @@ Partial Public Class Rpt_Package_FS_Batch
                     If pclsRptPackageFSBatch.gf_RetrieveRecord(Me, blnLoaded, Me.chkShowAll, True) = True Then        'Check Exist Data
                         If blnCopy = False Then  'Check If Save As
                             blnFound = True
+                        Else
+                            blnGoOn = True
                         End If
                     Else
                         blnFound = False

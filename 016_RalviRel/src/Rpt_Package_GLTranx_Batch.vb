@@ -434,6 +434,8 @@ Public Class Rpt_Package_GLTranx_Batch
                         If .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, Me.Name, cboEntity, cboLevel, txtSuffix, chkDefaultName, txtFileName, cboExcludeActivity, chkEdit, chkDoNotRemove, bStatus, chkShowAll, True) Then
                             If blnCopy = False Then
                                 blnFound = True
+                            Else
+                                blnSave = True
                             End If
                         Else
                             blnFound = False

@@ -517,6 +517,8 @@ Public Class Rpt_Package_NTFS_Batch
                         If .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, Me.Name, cboGroup, cboEntity, txtSuffix, chkDefaultName, txtFileName, cboTransaction, cboCategory, cboView, rdYearToPeriod, rdYearToQuarter, rdYearToDate, chkRemoveZero, chkCategoryAlternateText, chkTranxAlternateText, chkShowHideCol, chkShowHiddenRow, chkShowHiddenDesc, chkDoNotRemove, blnNavigate, chkShowAll, True) = True Then
                             If blnCopy = False Then 'For copy do not need to run because finvalid
                                 blnConfirm = True
+                            Else
+                                blnRetrieve = True
                             End If
                         Else
                             blnConfirm = False

@@ -419,6 +419,8 @@ Public Class Trx_CFTranDescExtend_Batch
 
                             If Not blnCopy Then
                                 DoSave = True
+                            Else
+                                DoSearchAfterSave = True
                             End If
 
                         Else

@@ -324,7 +324,7 @@ Public Class Trx_COAExtend_Batch
                         blnProceed = False : blnOK = True
                     End If
                 ElseIf gclsTrxCOAExtendBatch.gf_RetrieveRecord(Me.dgvDetails, Me.cboBatch, Me.ChkAll, Me.Name, blnFound, Me.chkShowAll, True) = True Then
-                    If blnCopy = False Then blnProceed = True
+                    If blnCopy = False Then blnProceed = True Else blnOK = True
                 Else
                     blnProceed = False
                 End If
