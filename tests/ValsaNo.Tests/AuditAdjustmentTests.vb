@@ -36,4 +36,17 @@ Public Class AuditAdjustmentTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ClickingTheOpenDetailsTabKeepsUnsavedEditsMarked()
+        Using frm As New ValsaNo.Trx_AuditAdjustment
+            Dim tabInfomation As TabControl = frm.Controls.Find("tabInfomation", True)(0)
+            tabInfomation.SelectedIndex = 1
+            frm.mblnDirty = FMergeBusiness.clsData.Modified.Dirty
+
+            GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(tabInfomation, New Object() {EventArgs.Empty})
+
+            Assert.Equal(FMergeBusiness.clsData.Modified.Dirty, frm.mblnDirty)
+        End Using
+    End Sub
+
 End Class
