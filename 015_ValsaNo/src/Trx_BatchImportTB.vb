@@ -47,9 +47,10 @@ Public Class Trx_BatchImportTB
     Private Sub Trx_BatchImportTB_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         currentAssemblyFullName = System.Reflection.Assembly.GetExecutingAssembly().GetName().Name
         gf_LoadLocalSaveFormDefaultDir(Me.Name, sConsoleDefaultDir, currentAssemblyFullName)
-        ' This assignment raises TextChanged, so a non-empty default folder moves mblnDirty from
-        ' mbNew to mbNEdit right after Load.
+        ' This assignment raises TextChanged, so mblnDirty is set back to mbNew after it, as the
+        ' untouched form is still new.
         txtImportLocation.Text = sConsoleDefaultDir
+        mblnDirty = Modified.mbNew
     End Sub
 
     ''' <summary>
@@ -316,7 +317,7 @@ Public Class Trx_BatchImportTB
                     .FilterIndex = 1
                     .RestoreDirectory = False
                 End With
-                If dgvDetails.Rows(e.RowIndex).Cells(e.ColumnIndex).Value > "" Then
+                If clsExtended.IsDBStrNull(dgvDetails.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) <> "" Then
                     OpenFileDialog.FileName = (CType(dgvDetails.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, String))
                 End If
                 If OpenFileDialog.ShowDialog(Me) = DialogResult.OK Then
