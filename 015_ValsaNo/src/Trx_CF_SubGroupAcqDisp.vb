@@ -44,9 +44,11 @@ Public Class Trx_CF_SubGroupAcqDisp
             dgvDetails.Enabled = False
             bIsLoadForm = False
             ' The view permission for "CashFlowTrans" is checked after setup, and the form closes
-            ' if it fails. Any exception during load is swallowed.
+            ' if it fails. Any exception during load is shown and the form closes.
             If clsData.gf_ValidateAllowViewForm("CashFlowTrans", clsData.UserGroupId, False) = False Then Me.Close()
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            Me.Close()
         End Try
     End Sub
 
@@ -223,6 +225,7 @@ Public Class Trx_CF_SubGroupAcqDisp
                                 Dim objTemp As Object = dDBNullTemp.ToString("N2")
                                 .Value = clsExtend.gf_NumBoxFormatNumber(objTemp)
                             End With
+                            bCellIsChange = False
                         End If
                     End If
                     ' Changing the sub-category clears the account, its description and the
@@ -339,6 +342,7 @@ Public Class Trx_CF_SubGroupAcqDisp
         bIsLoadForm = False
         cboEntity.Focus()
         mblnDirty = clsData.Modified.No
+        iDeleteDirty = 0
         tabInfomation.SelectTab("tabpDetails")
     End Sub
 
