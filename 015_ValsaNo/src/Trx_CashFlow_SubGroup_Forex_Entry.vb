@@ -53,7 +53,8 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
                 Me.Close()
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            Me.Close()
         End Try
     End Sub
 #End Region
@@ -347,8 +348,8 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
                 .Rows(e.RowIndex).Cells("CashFlow_Extra").Style.BackColor = Color.Beige
                 .Rows(e.RowIndex).Cells("Rate").ReadOnly = True
                 .Rows(e.RowIndex).Cells("Rate").Style.BackColor = Color.Beige
-                .Rows(e.RowIndex).Cells("LocalAmt").ReadOnly = True
-                .Rows(e.RowIndex).Cells("LocalAmt").Style.BackColor = Color.Beige
+                .Rows(e.RowIndex).Cells("LocalAmount").ReadOnly = True
+                .Rows(e.RowIndex).Cells("LocalAmount").Style.BackColor = Color.Beige
             End With
         Catch ex As Exception
 
@@ -610,7 +611,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
@@ -901,7 +902,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
                     ' Both the main category and the extra code Tags must be set before a row is
                     ' recalculated.
                     If clsExtended.IsDBStrNull(.Rows(i).Cells("MainCat").Tag) <> "" And clsExtended.IsDBStrNull(.Rows(i).Cells("CashFlow_Extra_Code").Tag) <> "" Then
-                        .Rows(i).Cells("Rate").Value = clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numClosingRate.Text))
+                        .Rows(i).Cells("Rate").Value = clsExtend.gf_NumBoxFormatNumber(FMergeBusiness.clsExtended.IsDBNumberNull(numAddAvrRate.Text))
                         .Rows(i).Cells("LocalAmount").Value = FMergeBusiness.clsExtended.FormatNumber(( _
                            FMergeBusiness.clsExtended.FormatNumber((FMergeBusiness.clsExtended.IsDBNumberNull(.Rows(i).Cells("Amount").Value))) * _
                            FMergeBusiness.clsExtended.IsDBNumberNull(.Rows(i).Cells("Rate").Value)), False)
