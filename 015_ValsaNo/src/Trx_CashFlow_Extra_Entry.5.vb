@@ -81,6 +81,7 @@ Partial Public Class Trx_CashFlow_Extra_Entry
         End With
         cboEntity.Focus()
         mblnDirty = clsData.Modified.Unmodified
+        iDeleteDirty = 0
 
         tabCashFlowExtra.SelectTab("TabCFMovGroup")
         tabInfomation.SelectTab("tabpDetails")

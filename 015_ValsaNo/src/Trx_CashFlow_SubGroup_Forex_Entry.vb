@@ -492,6 +492,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Entry
 
         cboEntity.Focus()
         mblnDirty = False
+        iDeleteDirty = 0
         tabCashFlowSubGroup.SelectTab("TabpCFSubGroup")
         tabInfomation.SelectTab("tabpDetails")
     End Sub
