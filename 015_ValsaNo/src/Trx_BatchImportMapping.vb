@@ -521,7 +521,7 @@ Public Class Trx_BatchImportMapping
                 ' FilterIndex 1 makes the older .xls format the default choice.
                 OpenFileDialog.FilterIndex = 1
                 OpenFileDialog.RestoreDirectory = False
-                If .Rows(e.RowIndex).Cells(e.ColumnIndex).Value > "" Then
+                If clsExtended.IsDBStrNull(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) <> "" Then
                     OpenFileDialog.FileName = .Rows(e.RowIndex).Cells(e.ColumnIndex).Value
                 End If
 

@@ -480,7 +480,7 @@ Public Class Trx_BatchImportTBAssociate
             OpenFileDialog.FilterIndex = 1      'Set default display
             OpenFileDialog.RestoreDirectory = False
 
-            If dgvDetails.Rows(e.RowIndex).Cells(e.ColumnIndex).Value > "" Then
+            If clsExtended.IsDBStrNull(dgvDetails.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) <> "" Then
                 OpenFileDialog.FileName = dgvDetails.Rows(e.RowIndex).Cells(e.ColumnIndex).Value    'set value per cell
             End If
 
