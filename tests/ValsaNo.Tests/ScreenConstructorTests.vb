@@ -131,4 +131,49 @@ Public Class ScreenConstructorTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A row of the other NCI acquisition grid takes the average rate, as the import batch does, whether
+    ''' edited or refreshed.
+    ''' </summary>
+    <Fact>
+    Public Sub ForexEntryOtherAcquisitionRowTakesTheAverageRateOnEditAndRefresh()
+        Using frm As New ValsaNo.Trx_CashFlow_SubGroup_Forex_Entry
+            Dim dg As FMerge_DataGridViewEntry = Find(frm, "dgvMIAcqDispOther")
+            Call New ValsaNo.clsTrxCashFlowSubGroupForexEntry().gf_Initializeform(Find(frm, "dgvCFSubGroupForex"), Find(frm, "dgvMIAcqDispEx"), dg)
+            Find(frm, "numClosingRate").Text = "3"
+            Find(frm, "numAddAvrRate").Text = "2"
+            dg.Rows.Add()
+            dg.Rows(0).Cells("MainCat").Tag = "1"
+            dg.Rows(0).Cells("CashFlow_Extra_Code").Tag = "5"
+            dg.CurrentCell = dg.Rows(0).Cells("Amount")
+            dg.Rows(0).Cells("Amount").Value = "1000"
+            dg.CurrentCell = dg.Rows(0).Cells("Rate")
+            Assert.Equal(2000.0, CDbl(dg.Rows(0).Cells("LocalAmount").Value))
+
+            frm.GetType().GetMethod("ps_RefreshCFSubGroupMIAcqDispOtherDGVRateDetail", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, New Object() {dg, Find(frm, "txtTotalNCIAcqDispOther")})
+            Assert.Equal(2000.0, CDbl(dg.Rows(0).Cells("LocalAmount").Value))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' An amount edit does not make a later pass through the unchanged sub-category clear the row.
+    ''' </summary>
+    <Fact>
+    Public Sub SubGroupAcqDispKeepsTheRowWhenTheSubCategoryIsOnlyPassed()
+        Using frm As New ValsaNo.Trx_CF_SubGroupAcqDisp
+            Dim dg As FMerge_DataGridViewEntry = Find(frm, "dgvDetails")
+            Call New ValsaNo.clsTrxCFSubGroupAcqDisp().gf_Initializeform(dg)
+            dg.Rows.Add()
+            dg.Rows(0).Cells("CDSubCat").Value = "Acquisition"
+            dg.Rows(0).Cells("AccCode").Value = "A100"
+            frm.GetType().GetField("bIsLoadForm", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(frm, False)
+            dg.CurrentCell = dg.Rows(0).Cells("Amount")
+            dg.Rows(0).Cells("Amount").Value = "500"
+            dg.CurrentCell = dg.Rows(0).Cells("CDSubCat")
+            dg.CurrentCell = dg.Rows(0).Cells("AccDesc")
+            Assert.Equal("A100", dg.Rows(0).Cells("AccCode").Value)
+            Assert.Equal(500.0, CDbl(dg.Rows(0).Cells("Amount").Value))
+        End Using
+    End Sub
+
 End Class
