@@ -324,7 +324,7 @@ Public Class Trx_BatchImportMapping
                             chkEffectiveCOA.Checked = True
                             Call EffectiveCOAVisible(True)
 
-                            ' A batch read from storage starts as Saved and with every row shown.
+                            ' A batch read from storage starts as Saved, showing its selected rows.
                             ' A name that is not found leaves the form marked as Changed.
                             If blnRetrieve Then
                                 pclsTrx_BatchImportTB.gf_IntializeForm(dgvDetails, cboPeriod, Me.Name)
