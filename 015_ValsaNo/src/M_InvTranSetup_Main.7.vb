@@ -103,16 +103,21 @@ Partial Public Class M_InvTranSetup_Main
 
     ''' <summary>
     ''' Does nothing on the first row (iCurRow = 0). iCurRow changes only after RetrieveFormData
-    ''' returns, so a failed load keeps the old position.
+    ''' returns, so a failed load keeps the old position, with sFinCode put back.
     ''' </summary>
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
         Try
 
             If iCurRow > 0 Then
                 ' Column 0 of the summary grid supplies the sFinCode that RetrieveFormData loads.
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
                 blnLoadForm = True
-                Call RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    blnLoadForm = False
+                    Exit Sub
+                End If
                 blnLoadForm = False
                 blnDetailDirty = False
                 iDeleteDirty = 1
@@ -128,13 +133,18 @@ Partial Public Class M_InvTranSetup_Main
     End Sub
 
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
         Try
 
             ' The last row index is Count - 1. An empty grid gives -1, so nothing moves.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
                 blnLoadForm = True
-                Call RetrieveFormData()
+                If Not RetrieveFormData() Then
+                    sFinCode = sPrevCode
+                    blnLoadForm = False
+                    Exit Sub
+                End If
                 blnLoadForm = False
                 blnDetailDirty = False
                 iDeleteDirty = 1

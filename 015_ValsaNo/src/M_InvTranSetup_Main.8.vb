@@ -6,10 +6,10 @@ Imports DrateTix
 Partial Public Class M_InvTranSetup_Main
     Inherits bsForm
     ''' <summary>
-    ''' Loads a saved record into the form. Any exception is reported, and the form keeps whatever
-    ''' was filled before it.
+    ''' Loads a saved record into the form and returns True when it loads. Any exception is reported,
+    ''' and the form keeps whatever was filled before it.
     ''' </summary>
-    Private Sub RetrieveFormData()
+    Private Function RetrieveFormData() As Boolean
         Try
             Dim blnResultOK As Boolean
 
@@ -39,6 +39,7 @@ Partial Public Class M_InvTranSetup_Main
 
                     'For businessca checking, compute the alter date(-1) if not this script may err cz block date and completed date will be the same.
                     blnSaveGenerateValidate = False
+                    RetrieveFormData = True
                 End If
             End With
 
@@ -71,7 +72,7 @@ Partial Public Class M_InvTranSetup_Main
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
         End Try
-    End Sub
+    End Function
 
     ''' <summary>
     ''' blnControl affects only the transaction type radios. The rest depends on sFinCode and
