@@ -53,9 +53,9 @@ Public Class clsWProcessOtherInvestmentDisposal
                 .Columns.Insert(0, New FMerge_DataGridViewEntry.CalendarColumn)
                 .Columns(0).HeaderText = "Date"
                 .Columns(0).Tag = "Trx_Date"
-                ' Widths come from header text lengths. Here Len("Date") = 4. Below, for example,
-                ' Len("Date") * 60 = 240 and Len("Account Code") * 25 = 300.
-                .Columns(0).Width = Len(.Columns(0).HeaderText)
+                ' Widths come from header text lengths, for example Len("Date") * 60 = 240 and
+                ' Len("Account Code") * 25 = 300.
+                .Columns(0).Width = Len(.Columns(0).HeaderText) * 60
 
                 .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Account Code"
@@ -97,6 +97,7 @@ Public Class clsWProcessOtherInvestmentDisposal
 
             End With
         End If
+        gf_IntializeForm = True
     End Function
 
     Public Function gf_ShareHolderPercentage(ByRef cbInvesting As Integer, ByVal cboEntity As Integer, ByRef intPeriod As Integer) As Double
@@ -127,6 +128,7 @@ Public Class clsWProcessOtherInvestmentDisposal
 
         Catch ex As Exception
             gf_ShareHolderPercentage = 0
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -373,6 +375,7 @@ Public Class clsWProcessOtherInvestmentDisposal
                 .Columns(8).Name = "COA_LevelOne_Code"
 
             End With
+            gf_WizardAcqInitialize = True
 
         Catch ex As Exception
             gf_WizardAcqInitialize = False
@@ -649,7 +652,11 @@ Public Class clsWProcessOtherInvestmentDisposal
 
                     dtmDate.Value = CDate(dgvList.Rows(i).Cells("Trx_Date").Value)
                     'delete Acq Import data
-                    gf_ClearDuplicateAssociateTB(cboEntity, dtmDate)
+                    If gf_ClearDuplicateAssociateTB(cboEntity, dtmDate) = False Then
+                        gf_RollbackTrans()
+                        gf_DeleteSelectedPreAcq = False
+                        Exit Function
+                    End If
                 End If
                 ProgressBarCOA.Increment(1)
 

@@ -43,7 +43,7 @@ Public Class clsWProcessOtherInvestmentTB
             .Columns.Insert(0, New DrateTix.FMerge_DataGridViewEntry.CalendarColumn)
             .Columns(0).HeaderText = "Date"
             .Columns(0).Tag = "Trx_Date"
-            .Columns(0).Width = Len(.Columns(0).HeaderText)
+            .Columns(0).Width = Len(.Columns(0).HeaderText) * 60
 
             'Account Code
             .Columns.Insert(1, New DrateTix.FMerge_DataGridViewEntry.LookupColumn)
@@ -104,6 +104,7 @@ Public Class clsWProcessOtherInvestmentTB
         End If
 
         dtbl = Nothing
+        gf_IntializeForm = True
     End Function
 
     Public Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
@@ -165,7 +166,7 @@ Public Class clsWProcessOtherInvestmentTB
                     End If
             End Select
         Catch ex As Exception
-
+            gf_Validate = False
         End Try
     End Function
 
@@ -253,14 +254,12 @@ Public Class clsWProcessOtherInvestmentTB
                             "Description='" & dtCOA.Rows(i).Item(1).ToString().Replace("'", "''") & "' "
                     ds = gf_ExecuteDataset(sSql)
 
-                    If ds.Tables(0).Rows.Count > 0 Then
-                        gf_CheckIsCOAExitsInExcel = True
-                    Else
+                    If ds.Tables(0).Rows.Count = 0 Then
                         gf_CheckIsCOAExitsInExcel = False
                         gclsError.gf_ErrorHandler("The Code is '" & dtCOA.Rows(i).Item(0) & "' and Description is '" & dtCOA.Rows(i).Item(1) & "' not found, please perform Chart of Account Mapping before proceed.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
                     End If
 
-                    ProgressBar.Increment(i)
+                    ProgressBar.Increment(1)
                 Next
                 dtCOA = Nothing
             End If
@@ -334,17 +333,14 @@ Public Class clsWProcessOtherInvestmentTB
                     If i = 0 Then
                         strFiscalYear = "(" & ds.Tables(0).Rows(i).Item("Fin_Year_Code")
                     Else
-                        If i = ds.Tables(0).Rows.Count - 1 Then
-                            strFiscalYear = ds.Tables(0).Rows(i).Item("Fin_Year_Code") & ","
-                        Else
-                            strFiscalYear = ds.Tables(0).Rows(i).Item("Fin_Year_Code") & ")"
-                        End If
+                        strFiscalYear = strFiscalYear & "," & ds.Tables(0).Rows(i).Item("Fin_Year_Code")
                     End If
                 Next
+                strFiscalYear = strFiscalYear & ")"
 
                 ds.Dispose()
 
-                sSql = "SELECT * FROM " & _
+                sSql = "SELECT * " & _
                         "FROM   Trx_TBImport WITH (NOLOCK)  " & _
                         "INNER JOIN M_Period WITH (NOLOCK) ON Trx_TBImport.Fin_Period_Code = M_Period.Fin_Period_Code  " & _
                         "INNER JOIN M_Year WITH (NOLOCK) ON M_Period.Fin_Year_Code = M_Year.Fin_Year_Code " & _
@@ -391,7 +387,7 @@ Public Class clsWProcessOtherInvestmentTB
                     sSql = "SELECT * FROM Trx_PreAcq_TBImport WITH (NOLOCK) WHERE GroupCode='" & gCompanyCode & "' AND " & _
                                 "ISNULL(EntityCode,0)=ISNULL('" & cboEntity.Text("Fin_Entity_Main_Code") & "',0) AND " & _
                                 "ISNULL(SubGroupCode,0)=0 AND " & _
-                                "CONVERT(char(10), Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy") & "' AND " & _
+                                "CONVERT(char(10), Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' AND " & _
                                 "PreAcqType='NewAcq'"
                 Else
                     sSql = "SELECT * FROM Trx_TBImport WITH (NOLOCK) WHERE GroupCode='" & gCompanyCode & "' AND " & _
@@ -597,7 +593,7 @@ Public Class clsWProcessOtherInvestmentTB
                             End With
                             gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sprocName, paramGroupCode, paramSubGroupCode, paramEntityCode, paramFinPeriod, paramTrxDate, paramAccSource, paramDebit, paramCredit, paramOthType, paramInvestCoCode, paramForexRate, ParamForexClosingRate)
                         End If
-                        ProgressBar.Increment(i)
+                        ProgressBar.Increment(1)
                     Next
                 End With
             End If
@@ -1657,10 +1653,14 @@ LoopInner:
 
                 If dgvPreAcqList.Rows(i).Cells("Select").Value = True Then
                     dtpPickerDate.Value = dgvPreAcqList.Rows(i).Cells("Trx_Date").Value
-                    gf_ClearDuplicateTB(cboEntity, chkImportPreAcq, dtpPickerDate, (dgvPreAcqList.Rows(i).Cells("OthType").Value), "Normal")
+                    If gf_ClearDuplicateTB(cboEntity, chkImportPreAcq, dtpPickerDate, (dgvPreAcqList.Rows(i).Cells("OthType").Value), "Normal") = False Then
+                        gf_RollbackTrans()
+                        gf_DeleteSelectedPreAcq = False
+                        Exit Function
+                    End If
                 End If
 
-                ProgressBarCOA.Increment(i)
+                ProgressBarCOA.Increment(1)
             Next
 
             gf_CommitTrans()
@@ -1703,7 +1703,7 @@ LoopInner:
                   " Trx_OtherInvestment_TBImport.GroupCode = '" & gCompanyCode & "' AND " & _
                   " ISNULL(Trx_OtherInvestment_TBImport.EntityCode , 0) = ISNULL('" & cboEntity.Text("Fin_Entity_Main_Code") & "', 0) AND " & _
                   " ISNULL(Trx_OtherInvestment_TBImport.SubGroupCode, 0) = '0' AND " & _
-                  " CONVERT(char(10), Trx_OtherInvestment_TBImport.Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy") & "' AND " & _
+                  " CONVERT(char(10), Trx_OtherInvestment_TBImport.Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' AND " & _
                  " Trx_OtherInvestment_TBImport.OthType='" & sImportType & "' AND " & _
                   " Fin_Period_Code=" & gf_Period(dtDate.Value)
 
@@ -1865,7 +1865,7 @@ LoopInner:
        "      Trx_OtherInvestment_TBImport.GroupCode = '" & gCompanyCode & "' AND " & _
        "      ISNULL(Trx_OtherInvestment_TBImport.EntityCode , 0) = ISNULL('" & cboEntity.Text("Fin_Entity_Main_Code") & "', 0) AND " & _
        "      ISNULL(Trx_OtherInvestment_TBImport.SubGroupCode, 0) = '0' AND " & _
-       "      CONVERT(char(10), Trx_OtherInvestment_TBImport.Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy") & "' AND " & _
+       "      CONVERT(char(10), Trx_OtherInvestment_TBImport.Trx_Date, 101)='" & dtDate.Value.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "' AND " & _
        "      Trx_OtherInvestment_TBImport.OthType='" & sImportType & "' AND " & _
        "      Fin_Period_Code='" & gf_Period(dtDate.Value) & "' AND " & _
        "      (Trx_OtherInvestment_TBImport.Forex_Debit <> 0 OR Trx_OtherInvestment_TBImport.Forex_Credit <> 0)"
@@ -2167,6 +2167,7 @@ LoopInner:
             End If
         Catch ex As Exception
             gf_CheckAcqCorrectPeriod = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 

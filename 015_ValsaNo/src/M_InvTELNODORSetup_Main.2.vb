@@ -72,6 +72,8 @@ Partial Public Class M_InvTELNODORSetup_Main
                 End If
             End With
         Catch ex As Exception
+            bCellIsChange = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -132,6 +134,8 @@ Partial Public Class M_InvTELNODORSetup_Main
                 End If
             End With
         Catch ex As Exception
+            bCellIsChange = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -187,6 +191,8 @@ Partial Public Class M_InvTELNODORSetup_Main
                 End If
             End With
         Catch ex As Exception
+            bCellIsChange = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -240,6 +246,8 @@ Partial Public Class M_InvTELNODORSetup_Main
                 End If
             End With
         Catch ex As Exception
+            bCellIsChange = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -293,13 +301,16 @@ Partial Public Class M_InvTELNODORSetup_Main
                                 pclsMInvTELNODORSetup.gf_DGVCompute(0, iRow - 1, dgvTranx, dtblTranx, dgvSales, dtblSales, dgvCost, dtblCosts, dgvUnrealProf, dtblUnrealProf, dgvDTA, dtblDTA, cboTaxRateCategory, dgvDisp, dtblDisp)
                             End If
                             frmDisp.Close()
+                            frmDisp.Dispose()
                             frmDisp = Nothing
                         Catch ex As Exception
+                            MsgBox(ex.Message)
                         End Try
                     End If
                 End If
             End With
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 

@@ -253,6 +253,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -272,6 +273,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -358,6 +360,8 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                         If .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, Me.Name, False, cboExportOption, cboImportOption, blnUnchanged, chkShowAll, True) Then
                             If blnCopy = False Then
                                 blnCont = True
+                            Else
+                                blnContinue = True
                             End If
                         Else
                             blnCont = False

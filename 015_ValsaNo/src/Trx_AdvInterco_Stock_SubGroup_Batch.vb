@@ -233,12 +233,13 @@ Public Class Trx_AdvInterco_Stock_SubGroup_Batch
                 If .gf_ValidateUserSecurities(True) = True Then
                     If .gf_Validate(objError, Me.dgvDetails, Me.cboBatch, Me.cboPeriod, True, Nothing, Nothing, Me.cboImportOption, Me.txtImportLocation, "Save") = True Then
                         ' The form closes only when the rights check, validation and save all
-                        ' return True. An exception is discarded and leaves the form open.
+                        ' return True. An exception is reported and leaves the form open.
                         If .gf_SaveRecord(dgvDetails, cboBatch.Text, Me.txtImportLocation, Me.Name, True, Nothing, Me.cboImportOption) = True Then Me.Close()
                     End If
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
 
@@ -260,7 +261,7 @@ Public Class Trx_AdvInterco_Stock_SubGroup_Batch
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -352,10 +353,10 @@ Public Class Trx_AdvInterco_Stock_SubGroup_Batch
                     End If
                 Else
                     ' No batch has been loaded yet. The user is asked only when the typed name
-                    ' already exists and copy mode is off. Otherwise neither flag is set and the
-                    ' text is kept as a new name.
+                    ' already exists and copy mode is off. In copy mode an existing name goes on to
+                    ' the check below, which refuses it; a new name is kept.
                     If .gf_RetrieveRecord(Me.dgvDetails, Me.cboBatch, Me.txtImportLocation, Me.ChkAll, Me.Name, True, Nothing, Me.cboImportOption, blnSuccessRetrieve, Me.chkShowAll, True) Then
-                        If Not blnCopy Then blnRetrieve = True
+                        If Not blnCopy Then blnRetrieve = True Else pblnReturn = True
                     Else
                         blnRetrieve = False
                     End If

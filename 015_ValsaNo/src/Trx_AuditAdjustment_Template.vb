@@ -67,6 +67,8 @@ Public Class Trx_AuditAdjustment_Template
 
             End With
         Catch ex As Exception
+            MsgBox(ex.Message)
+            Me.Close()
         End Try
     End Sub
 
@@ -491,7 +493,6 @@ Public Class Trx_AuditAdjustment_Template
             End With
         Else
             txtCode.Focus()
-            mblnDirty = False
         End If
 
     End Sub

@@ -264,7 +264,7 @@ Public Class Trx_BatchImportMapping
 
                 Else
                     If .gf_RetrieveRecord(dgvDetails, txtImportLocation, cboBatch, blnRetrieve, chkIncludeSegment, True) Then
-                        If Not blnCopy Then blnTempValid = True
+                        If Not blnCopy Then blnTempValid = True Else blnValid = True
                     Else
                         blnTempValid = False
                     End If
@@ -324,7 +324,7 @@ Public Class Trx_BatchImportMapping
                             chkEffectiveCOA.Checked = True
                             Call EffectiveCOAVisible(True)
 
-                            ' A batch read from storage starts as Saved and with every row shown.
+                            ' A batch read from storage starts as Saved, showing its selected rows.
                             ' A name that is not found leaves the form marked as Changed.
                             If blnRetrieve Then
                                 pclsTrx_BatchImportTB.gf_IntializeForm(dgvDetails, cboPeriod, Me.Name)
@@ -521,7 +521,7 @@ Public Class Trx_BatchImportMapping
                 ' FilterIndex 1 makes the older .xls format the default choice.
                 OpenFileDialog.FilterIndex = 1
                 OpenFileDialog.RestoreDirectory = False
-                If .Rows(e.RowIndex).Cells(e.ColumnIndex).Value > "" Then
+                If clsExtended.IsDBStrNull(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) <> "" Then
                     OpenFileDialog.FileName = .Rows(e.RowIndex).Cells(e.ColumnIndex).Value
                 End If
 
