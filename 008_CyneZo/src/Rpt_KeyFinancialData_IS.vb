@@ -313,13 +313,8 @@ Public Class Rpt_KeyFinancialData_IS
             clsExtended.gf_retrieveLookUpPeriod(cboFromPeriod, lblFromPeriod.Text)
             cboFromPeriod.Focus()
             rdCommonEvent()
-            If rdAnalysis.Name = "rdAnalysisQuarterly" Then
-                chkCompare.Checked = True
-                chkCompare.Enabled = False
-            Else
-                chkCompare.Checked = False
-                chkCompare.Enabled = False
-            End If
+            chkCompare.Checked = (rdAnalysis.Name = "rdAnalysisQuarterly")
+            chkCompare.Enabled = False
         Else
             chkCompare.Checked = False
             chkCompare.Enabled = False
