@@ -83,7 +83,7 @@ Public Class clsWCopyJournalEntryData
 
             lstrSQL = "SELECT Fin_BI_KeyFinan_Journal_Code, JournalNo FROM Trx_BI_KeyFinancial_Journal_Main  WITH (NOLOCK) " & _
                       "WHERE GroupCode='" & FMergeBusiness.clsData.GroupId & "' AND Fin_BI_ReportingCode = '" & lf_QuoteText(cboGroup.Text("Fin_BI_ReportingCode")) & "' AND" & _
-                      "       JournalDate= CONVERT(DATETIME, CONVERT(CHAR(25), '" & CDate(dtpDate.Value).ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "', 106)) AND" & _
+                      "       JournalDate= CONVERT(DATETIME, CONVERT(CHAR(25), '" & dtpDate.Value.ToString("dd MMM yyyy", System.Globalization.CultureInfo.InvariantCulture) & "', 106)) AND" & _
                       "       AggregateCode ='" & lstrAggregateCode.Replace("'", "''") & "'"
 
             If sMainJEJournalNo <> "" Then
