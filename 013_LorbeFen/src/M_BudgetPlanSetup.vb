@@ -203,44 +203,28 @@ Public Class M_BudgetPlanSetup
     End Sub
 
     Private Sub NavigateUp()
-        Dim sPrevCode As String = sFinCode
-        Dim sPrevText As String = txtCode.Text
-        Dim sPrevDesc As String = txtDescription.Text
-        Dim PrevDirty As Modified = mblnDirty
-        Try
-            ' Row 0 is the top of the grid, so Up does nothing there.
-            If iCurRow > 0 Then
-                sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
-                Call RetrieveFormData(sFinCode)
-                ' The fields were just filled from the database, so they do not count as user
-                ' edits.
-                mblnDirty = Modified.Unmodified
-                ' The index moves only after the record has loaded without an exception.
-                iCurRow = iCurRow - 1
-            End If
-        Catch ex As Exception
-            ' A row that fails to load leaves the form on the record it showed before.
-            sFinCode = sPrevCode
-            txtCode.Text = sPrevText
-            txtDescription.Text = sPrevDesc
-            mblnDirty = PrevDirty
-            gclsError.gf_ErrorHandler(ex)
-        End Try
+        ' Row 0 is the top of the grid, so Up does nothing there.
+        If iCurRow > 0 Then NavigateTo(iCurRow - 1)
     End Sub
 
     Private Sub NavigateDown()
+        ' With 5 rows the last index is 4, so Down stops at iCurRow = 4.
+        If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then NavigateTo(iCurRow + 1)
+    End Sub
+
+    Private Sub NavigateTo(ByVal iRow As Integer)
         Dim sPrevCode As String = sFinCode
         Dim sPrevText As String = txtCode.Text
         Dim sPrevDesc As String = txtDescription.Text
         Dim PrevDirty As Modified = mblnDirty
         Try
-            ' With 5 rows the last index is 4, so Down stops at iCurRow = 4.
-            If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then
-                sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
-                Call RetrieveFormData(sFinCode)
-                mblnDirty = Modified.Unmodified
-                iCurRow = iCurRow + 1
-            End If
+            sFinCode = dgvSummary.dgvData.Rows(iRow).Cells(0).Value
+            Call RetrieveFormData(sFinCode)
+            ' The fields were just filled from the database, so they do not count as user
+            ' edits.
+            mblnDirty = Modified.Unmodified
+            ' The index moves only after the record has loaded without an exception.
+            iCurRow = iRow
         Catch ex As Exception
             ' A row that fails to load leaves the form on the record it showed before.
             sFinCode = sPrevCode
