@@ -328,11 +328,7 @@ Partial Public Class clsImport
                 ' must finish before this call.
                 If gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSqlProc, prmGroupCode, prmLoginID) = 0 Then
                     ' A failed post still drops the staging tables before returning False.
-                    sSql = sSqlTbl
-                    drcTemp = gf_ExecuteDataset(sSql)
-                    gf_DropData(drcTemp)
-
-                    gf_CashFlowExtraImport = False : Exit Function
+                    gf_CashFlowExtraImport = False : GoTo DropRestoreTables
                 End If
 
             End If

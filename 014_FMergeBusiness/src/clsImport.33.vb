@@ -107,14 +107,8 @@ Partial Public Class clsImport
                 ' The staged detail and lookup tables are still dropped below.
                 If dtMAdvIntercoStockExcludeMain.Rows.Count > 0 Then
                     If gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strProcedureName, sqlGroupCode, sqlLoginID) = 0 Then
-                        ' Exit Try jumps past the drop after End With, so the _Restore tables must
-                        ' be dropped here before leaving.
-                        strSQLString = strCheckExist
-                        dtChk = gf_ExecuteDataset(strSQLString)
-                        gf_DropData(dtChk)
-
                         pf_AdvIntercoStockExclSetup = False
-                        Exit Try
+                        GoTo DropRestoreTables
                     End If
                 End If
             End With
@@ -199,13 +193,8 @@ DropRestoreTables:
                 ' without main rows are staged and dropped unused.
                 If dtTrxCashFlowSubGroupInfoMain.Rows.Count > 0 Then
                     If gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strProcedureName, sqlGroupCode, sqlLoginid) = 0 Then
-                        ' Needed because Exit Try skips the normal drop below.
-                        strSQLString = strCheckExist
-                        dtChk = gf_ExecuteDataset(strSQLString)
-                        gf_DropData(dtChk)
-
                         gf_CashFlowSubGroupInfoImport = False
-                        Exit Try
+                        GoTo DropRestoreTables
                     End If
                 End If
             End With
@@ -387,13 +376,8 @@ DropRestoreTables:
                 ' one main row exists.
                 If dtTrxCashFlowSubGroupForexMain.Rows.Count > 0 Then
                     If gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strProcedureName, sqlGroupCode, sqlLoginid) = 0 Then
-                        ' Needed because Exit Try skips the normal drop below.
-                        strSQLString = strCheckExist
-                        dtChk = gf_ExecuteDataset(strSQLString)
-                        gf_DropData(dtChk)
-
                         gf_CashFlowSubGroupForexImport = False
-                        Exit Try
+                        GoTo DropRestoreTables
                     End If
                 End If
             End With

@@ -135,11 +135,8 @@ Partial Public Class clsImport
                 ' A result of 0 is treated as failure. The staging tables are dropped before
                 ' returning False.
                 If gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSQL, pCompanyCode) = 0 Then
-                    lDatasetTemp = gf_ExecuteDataset(sSQLChk)
-                    gf_DropData(lDatasetTemp)
-
                     gf_InvTELNODORSetup_Detail = False
-                    Exit Function
+                    GoTo DropRestoreTables
                 End If
             End If
 

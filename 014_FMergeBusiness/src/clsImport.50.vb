@@ -361,11 +361,8 @@ Partial Public Class clsImport
             ' A zero result counts as failure. The restore tables are dropped before returning
             ' False.
             If gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strFinproc, New SqlParameter() {prmCompanyCode}) = 0 Then
-                sSQLcmd1 = sSQLcmd
-                objDs = gf_ExecuteDataset(sSQLcmd1)
-                gf_DropData(objDs)
                 pf_M_InterCoDiv_Detail = False
-                Exit Function
+                GoTo DropRestoreTables
             End If
 
             ' On success the restore tables are dropped as well.
