@@ -53,7 +53,6 @@ Partial Public Class clsImport
 
     Private Function readXmlFile(ByRef lDataset As Data.DataSet, ByVal sImportLocation As String, ByVal sPassword As String, ByVal sPassStatus As Boolean) As String
         Dim tblCompName As New DataTable
-        Dim fs As FileStream
         Dim blnReturn As Boolean
 
         Try
@@ -61,8 +60,7 @@ Partial Public Class clsImport
                 blnReturn = Decrypt(sImportLocation, sPassword)
                 If blnReturn = True Then
                     Try
-                        fs = New IO.FileStream(sImportLocation, FileMode.Open)
-                        Using fs
+                        Using fs As New IO.FileStream(sImportLocation, FileMode.Open)
                             lDataset.ReadXml(fs)
                         End Using
                     Finally
@@ -70,8 +68,7 @@ Partial Public Class clsImport
                     End Try
                 End If
             Else
-                fs = New IO.FileStream(sImportLocation, FileMode.Open)
-                Using fs
+                Using fs As New IO.FileStream(sImportLocation, FileMode.Open)
                     lDataset.ReadXml(fs)
                 End Using
             End If
