@@ -330,9 +330,7 @@ gf_Validate_ErrHandler:
             objDirADEntry = New System.DirectoryServices.DirectoryEntry(DirEntrypath, sUserName, sPassword, System.DirectoryServices.AuthenticationTypes.Secure)
 
             Try
-                Dim objDirSearch As System.DirectoryServices.DirectorySearcher
-                objDirSearch = New System.DirectoryServices.DirectorySearcher(objDirADEntry)
-                Using objDirSearch
+                Using objDirSearch As New System.DirectoryServices.DirectorySearcher(objDirADEntry)
                     objDirSearch.FindOne()
                 End Using
             Catch
