@@ -558,21 +558,8 @@ Public Class clsWAcquisitionGoodwill
             numCredit.Text = FormatNumber(numCredit.Text, False)
 
             ' Whole-number rounding of each line can leave debits and credits apart by a few
-            ' units. The difference is absorbed into the row whose tag matches the goodwill
-            ' account.
+            ' units. The difference is absorbed into the goodwill row added above.
             If (numDebit.Text - numCredit.Text) <> 0 Then
-
-                With dgResult
-                    For iCount = iCountGoodwill To .Rows.Count - 1
-                        If clsExtended.IsDBNumberNothing(.Rows(iCount).Cells("Fin_COA_Code").Tag) <> 0 Then
-                            If .Rows(iCount).Cells("Fin_COA_Code").Tag = cboGoodwill.Text("Fin_COA_Code") Then
-                                iCountGoodwill = iCount
-                                Exit For
-                            End If
-                        End If
-                    Next
-
-                End With
 
                 ' If goodwill sits on the debit side, the difference is taken off it: debits
                 ' 21,502 against credits 21,500 take 2 off goodwill. If it sits on the credit
