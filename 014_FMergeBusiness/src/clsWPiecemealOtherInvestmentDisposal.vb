@@ -469,7 +469,6 @@ Public Class clsWPiecemealOtherInvestmentDisposal
         Dim dRowCount As Integer
         Dim dLoop As Integer, fLoop As Integer
         Dim i As Integer, dOr As Integer
-        Dim dNum As Integer = 0
         Dim dDebit As Double, dbCredit As Double, dAmount As Double
 
         Try
@@ -532,11 +531,22 @@ Public Class clsWPiecemealOtherInvestmentDisposal
                     If dsJournal Is Nothing Then dgResult.Rows.Clear() : Exit Function
                     If dsJournal.Tables(0).Rows.Count > 0 Then
                         For i = 0 To dsJournal.Tables(0).Rows.Count - 1
-                            ' Only the first line of all selected journals becomes a row
-                            ' directly. Later lines merge into a row with the same account.
-                            ' Local Debit and Credit fill both the forex and the hidden local
-                            ' columns.
-                            If dNum = 0 AndAlso dgResult.Rows.Count = 0 Then
+                            fLoop = 0
+                            ' Every row already tagged with the same account gets the amount
+                            ' added. Only the forex columns accumulate. The hidden Debit and
+                            ' Credit keep the values from when the row was added.
+                            For dOr = 0 To dgResult.Rows.Count - 1
+                                If dsJournal.Tables(0).Rows(i).Item("Fin_COA_Code") = dgResult.Rows(dOr).Cells(0).Tag Then
+                                    fLoop = 1
+                                    With dgResult
+                                        .Rows(dOr).Cells("Forex_Debit").Value = .Rows(dOr).Cells("Forex_Debit").Value + dsJournal.Tables(0).Rows(i).Item("Debit")
+                                        .Rows(dOr).Cells("Forex_Credit").Value = .Rows(dOr).Cells("Forex_Credit").Value + dsJournal.Tables(0).Rows(i).Item("Credit")
+                                    End With
+                                End If
+                            Next
+                            ' A line whose account has no row yet becomes a new row. Local Debit
+                            ' and Credit fill both the forex and the hidden local columns.
+                            If fLoop = 0 Then
                                 With dgResult
                                     .Rows.Add(1)
                                     Dim xRow As DataGridViewRow
@@ -550,40 +560,8 @@ Public Class clsWPiecemealOtherInvestmentDisposal
                                     xRow.Cells(5).Value = dsJournal.Tables(0).Rows(i).Item("Debit")
                                     xRow.Cells(6).Value = dsJournal.Tables(0).Rows(i).Item("Credit")
                                 End With
-                            Else
-                                fLoop = 0
-                                ' Every row already tagged with the same account gets the amount
-                                ' added. Only the forex columns accumulate. The hidden Debit and
-                                ' Credit keep the values from when the row was added.
-                                For dOr = 0 To dgResult.Rows.Count - 1
-                                    If dsJournal.Tables(0).Rows(i).Item("Fin_COA_Code") = dgResult.Rows(dOr).Cells(0).Tag Then
-                                        fLoop = 1
-                                        With dgResult
-                                            .Rows(dOr).Cells("Forex_Debit").Value = .Rows(dOr).Cells("Forex_Debit").Value + dsJournal.Tables(0).Rows(i).Item("Debit")
-                                            .Rows(dOr).Cells("Forex_Credit").Value = .Rows(dOr).Cells("Forex_Credit").Value + dsJournal.Tables(0).Rows(i).Item("Credit")
-                                        End With
-                                    End If
-                                Next
-                                If fLoop = 0 Then
-                                    With dgResult
-                                        .Rows.Add(1)
-                                        Dim xRow As DataGridViewRow
-                                        xRow = .Rows(.RowCount - 1)
-                                        xRow.Cells(0).Value = dsJournal.Tables(0).Rows(i).Item("COA_Code")
-                                        xRow.Cells(1).Value = dsJournal.Tables(0).Rows(i).Item("Chart")
-                                        xRow.Cells(0).Tag = dsJournal.Tables(0).Rows(i).Item("Fin_COA_Code")
-                                        xRow.Cells(1).Tag = dsJournal.Tables(0).Rows(i).Item("Fin_COA_Code")
-                                        xRow.Cells(2).Value = dsJournal.Tables(0).Rows(i).Item("Debit")
-                                        xRow.Cells(3).Value = dsJournal.Tables(0).Rows(i).Item("Credit")
-                                        xRow.Cells(5).Value = dsJournal.Tables(0).Rows(i).Item("Debit")
-                                        xRow.Cells(6).Value = dsJournal.Tables(0).Rows(i).Item("Credit")
-                                    End With
-                                End If
                             End If
                         Next i
-                        ' Set only after a journal that returned lines. A selected journal with no
-                        ' lines does not switch merging on.
-                        dNum = 1
                     End If
                 End If
             Next dLoop
