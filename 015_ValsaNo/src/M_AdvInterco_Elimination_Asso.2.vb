@@ -39,19 +39,16 @@ Partial Public Class M_AdvInterco_Elimination_Asso
             ' The modified flag is reset only after the defaults are set, so a freshly loaded form
             ' does not count as edited.
             mblnDirty = clsData.Modified.NotModify
-            Dim blnSecurityAllowed1 As Boolean
-            ' The view permission is checked after the form is built, and the form closes at once
-            ' when it is refused.
-            blnSecurityAllowed1 = clsData.gf_ValidateAllowViewForm("AdvInterCoSetup", clsData.UserGroupId)
-            If Not blnSecurityAllowed1 Then
-                Me.Close()
-            End If
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
-            If Not clsData.gf_ValidateAllowViewForm("AdvInterCoSetup", clsData.UserGroupId) Then
-                Me.Close()
-            End If
         End Try
+        Dim blnSecurityAllowed1 As Boolean
+        ' The view permission is checked after the form is built, also when building it failed,
+        ' and the form closes at once when it is refused.
+        blnSecurityAllowed1 = clsData.gf_ValidateAllowViewForm("AdvInterCoSetup", clsData.UserGroupId)
+        If Not blnSecurityAllowed1 Then
+            Me.Close()
+        End If
     End Sub
 
     Private Sub cboInvestingCo_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboInvestingCo.DataCompleteBinding
