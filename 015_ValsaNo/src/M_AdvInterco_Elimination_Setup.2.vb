@@ -70,18 +70,15 @@ Partial Public Class M_AdvInterco_Elimination_Setup
             ' This is reset after every default above is applied, so the form opens as unmodified
             ' even though those defaults were set in code.
             mblnDirty = Modified.No
-            ' The permission check runs only after the grids, lookups and defaults are set up, so
-            ' a user without view rights still gets a fully initialized form, and it is closed
-            ' from inside Load.
-            If gf_ValidateAllowViewForm("AdvInterCoSetup", UserGroupId, False) = False Then
-                Me.Close()
-            End If
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
-            If gf_ValidateAllowViewForm("AdvInterCoSetup", UserGroupId, False) = False Then
-                Me.Close()
-            End If
         End Try
+        ' The permission check runs only after the grids, lookups and defaults are set up, so
+        ' a user without view rights still gets a fully initialized form, and it is closed
+        ' from inside Load. It runs whether or not the setup failed.
+        If gf_ValidateAllowViewForm("AdvInterCoSetup", UserGroupId, False) = False Then
+            Me.Close()
+        End If
 
     End Sub
 
