@@ -107,10 +107,7 @@ Public Class GoodwillScheduleRulesTests
     <Fact>
     Public Sub ResultLineIsRecomputedWithoutRateAndOnTheUnroundedTrialBalance()
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
-        Dim dg As New FMerge_DataGridViewEntry With {.AllowUserToAddRows = False}
-        For Each sName As String In New String() {"FinCOACode", "PTB_Amount", "PrevTB_Amount", "PieceTB_Amount", "TB_Amount", "Rate", "PRate", "PARate", "CurRate", "CurARate", "Percentage", "Amount"}
-            dg.Columns.Add(sName, sName)
-        Next
+        Dim dg As FMerge_DataGridViewEntry = NewGrid({"FinCOACode", "PTB_Amount", "PrevTB_Amount", "PieceTB_Amount", "TB_Amount", "Rate", "PRate", "PARate", "CurRate", "CurARate", "Percentage", "Amount"})
         ' A minority interest P&L line whose rate is not entered yet.
         dg.Rows.Add("Sales", 1000, Nothing, Nothing, 400, "", Nothing, Nothing, Nothing, Nothing, 0.5, Nothing)
         Call New clsTrxGoodwillScheduleMain().ForexComputationResult(dg, 0, NewTypeLookUp("W_ComputationMinorityInterestPL"))

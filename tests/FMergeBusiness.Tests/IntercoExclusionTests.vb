@@ -6,17 +6,9 @@ Imports DrateTix
 ''' </summary>
 Public Class IntercoExclusionTests
 
-    Private Shared Function NewGrid(ByVal ParamArray aNames() As String) As FMerge_DataGridViewEntry
-        Dim dg As New FMerge_DataGridViewEntry With {.AllowUserToAddRows = False}
-        For Each sName As String In aNames
-            dg.Columns.Add(sName, sName)
-        Next
-        Return dg
-    End Function
-
     <Fact>
     Public Sub ExclusionRowsAfterAnUnsetRowStillRemoveTheirAccounts()
-        Dim dgCOAExclude As FMerge_DataGridViewEntry = NewGrid("EntityI", "EntityII", "AccCode")
+        Dim dgCOAExclude As FMerge_DataGridViewEntry = NewGrid({"EntityI", "EntityII", "AccCode"})
         dgCOAExclude.Columns.Add(New DataGridViewCheckBoxColumn With {.Name = "Exclude"})
         dgCOAExclude.Rows.Add("", "", "", False)
         dgCOAExclude.Rows.Add("Alpha", "Beta", "", True)
@@ -49,7 +41,7 @@ Public Class IntercoExclusionTests
         dgEntityExclude.Rows.Add(True, "12", "Alpha Partner", "Yes")
         dgEntityExclude.Rows.Add(True, "15", "Beta", "No")
         ' Beta / Alpha is already excluded, stored in the reverse order of the generated pair.
-        Dim dgCOAExclude As FMerge_DataGridViewEntry = NewGrid("EntityI", "EntityII", "AccCode", "AccDesc")
+        Dim dgCOAExclude As FMerge_DataGridViewEntry = NewGrid({"EntityI", "EntityII", "AccCode", "AccDesc"})
         dgCOAExclude.Rows.Add("Beta", "Alpha", "", "")
         dgCOAExclude.Rows(0).Cells(0).Tag = "15|No"
         dgCOAExclude.Rows(0).Cells(1).Tag = "12|No"

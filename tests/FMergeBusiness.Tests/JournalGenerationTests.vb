@@ -6,25 +6,6 @@ Imports DrateTix
 ''' </summary>
 Public Class JournalGenerationTests
 
-    Private Shared Function NewLookUp(ByVal sFinCOACode As String) As FMerge_LookUp
-        Dim dt As New DataTable
-        For Each sName As String In {"Fin_COA_Code", "COA_Code", "Description"}
-            dt.Columns.Add(sName)
-        Next
-        dt.Rows.Add(sFinCOACode, "2500", "Noncontrolling interest")
-        Dim cbo As New FMerge_LookUp With {.LookupDataBinding = dt, .ReturnValue = "Description"}
-        cbo.ReturnID(sFinCOACode, "Fin_COA_Code")
-        Return cbo
-    End Function
-
-    Private Shared Function NewGrid(ByVal aNames() As String) As FMerge_DataGridViewEntry
-        Dim dg As New FMerge_DataGridViewEntry With {.AllowUserToAddRows = False}
-        For Each sName As String In aNames
-            dg.Columns.Add(sName, sName)
-        Next
-        Return dg
-    End Function
-
     <Fact>
     Public Sub NetOfTheChosenAccountCountsEachRowThatHasAnAccountWhateverTheFirstRowHolds()
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
@@ -34,7 +15,7 @@ Public Class JournalGenerationTests
         Next
         Dim txtMI As New FMerge_NumberBox
 
-        Call New clsTrxReversalJournalScheduleMain().gf_TotalDebitCredit(New FMerge_LookUp, dg, NewLookUp("77"), txtMI, New FMerge_LookUp, New FMerge_NumberBox, _
+        Call New clsTrxReversalJournalScheduleMain().gf_TotalDebitCredit(New FMerge_LookUp, dg, NewAccount("77", "2500", "Noncontrolling interest"), txtMI, New FMerge_LookUp, New FMerge_NumberBox, _
                                                                          New FMerge_LookUp, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox)
         Assert.Equal(70.0, CDbl(txtMI.Text))
     End Sub
@@ -51,7 +32,7 @@ Public Class JournalGenerationTests
         Dim numPercentage, numMIAmt, numMIRate, numMIForexAmt As Double, intMICOACode As Integer
 
         ' 40% of the 100 and 50 lines is credited, and the noncontrolling interest takes the 60 debit.
-        Call New clsWPiecemealMinorityInterestDisposal().gf_Generate_JournalDips(NewGrid({}), dgResult, NewLookUp("77"), New FMerge_NumberBox, New FMerge_NumberBox, _
+        Call New clsWPiecemealMinorityInterestDisposal().gf_Generate_JournalDips(NewGrid({}), dgResult, NewAccount("77", "2500", "Noncontrolling interest"), New FMerge_NumberBox, New FMerge_NumberBox, _
                                                                                 New FMerge_NumberBox With {.Text = "1"}, txtDebit, txtCredit, New FMerge_LookUp With {.Text = "40"}, dgDisposal, _
                                                                                 numPercentage, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, "W_PiecemealMinorityInterestDisposal", _
                                                                                 New FMerge_LookUp, New FMerge_NumberBox)

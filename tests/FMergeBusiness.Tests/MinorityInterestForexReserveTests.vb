@@ -2,28 +2,6 @@ Imports DrateTix
 
 Public Class MinorityInterestForexReserveTests
 
-    Private Shared Function NewGrid(ByVal aNames() As String, ByVal ParamArray aLines()() As Object) As FMerge_DataGridViewEntry
-        Dim dg As New FMerge_DataGridViewEntry With {.AllowUserToAddRows = False}
-        For Each sName As String In aNames
-            dg.Columns.Add(sName, sName)
-        Next
-        For Each aLine As Object() In aLines
-            dg.Rows.Add(aLine)
-        Next
-        Return dg
-    End Function
-
-    Private Shared Function NewAccount(ByVal sFinCode As String, ByVal sCode As String, ByVal sDescription As String) As FMerge_LookUp
-        Dim dt As New DataTable
-        dt.Columns.Add("Fin_COA_Code")
-        dt.Columns.Add("COA_Code")
-        dt.Columns.Add("Description")
-        dt.Rows.Add(sFinCode, sCode, sDescription)
-        Dim cbo As New FMerge_LookUp With {.LookupDataBinding = dt, .ReturnValue = "Description"}
-        cbo.ReturnID(sFinCode, "Fin_COA_Code")
-        Return cbo
-    End Function
-
     <Fact>
     Public Sub ProfitSinceAcquisitionIsPostedAtTheRateGapWithoutABroughtForwardBalance()
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
