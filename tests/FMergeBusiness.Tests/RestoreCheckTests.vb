@@ -20,15 +20,9 @@ Public Class RestoreCheckTests
         Dim pclsImport As New clsImport
         Dim txtImportLocation As New DrateTix.FMerge_TextBox
         ' Without a database the menu caption query fails after the boxes are kept; its message is closed.
-        Dim closer As New Timer With {.Interval = 100}
-        AddHandler closer.Tick, Sub()
-                                    For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                        If frm.GetType.Name = "MessageBoxForm" Then frm.Close()
-                                    Next
-                                End Sub
-        closer.Start()
-        pclsImport.gf_IntializeForm(txtImportLocation, New DrateTix.FMerge_TextBox, New CheckBox, "", New OpenFileDialog)
-        closer.Dispose()
+        Using New MessageBoxCloser
+            pclsImport.gf_IntializeForm(txtImportLocation, New DrateTix.FMerge_TextBox, New CheckBox, "", New OpenFileDialog)
+        End Using
 
         txtImportLocation.Text = sBackup
         Assert.True(pclsImport.gf_Validate())
