@@ -179,7 +179,7 @@ Public Class Trx_Budget_JEntry_Template
         With Me.dgvDetails
             If bIsLoadForm = False Then
                 If .SelectedCells(0).ColumnIndex = 0 Or .SelectedCells(0).ColumnIndex = 1 Then
-                    If Convert.ToString(.SelectedCells(0).Value) <> "" Or Convert.ToString(.SelectedCells(0).Value) <> "" Then
+                    If Convert.ToString(.SelectedCells(0).Value) <> "" Then
                         bCellIsChange = True
                     End If
                 End If
