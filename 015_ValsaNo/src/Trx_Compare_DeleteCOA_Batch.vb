@@ -92,6 +92,7 @@ Public Class Trx_Compare_DeleteCOA_Batch
         ' As a background thread it does not keep the process alive after the form closes.
         BackgroundThread.IsBackground = True
         BackgroundThread.Start()
+        Dim blnInTrans As Boolean = False
         Try
 
             If pclsTrxCompareDeleteBatch.gf_ValidateUserSecurities(False) Then
@@ -111,21 +112,26 @@ Public Class Trx_Compare_DeleteCOA_Batch
                                         ' delete rolls back only that row and rows already
                                         ' committed stay deleted.
                                         clsConnection.gf_BeginTrans()
+                                        blnInTrans = True
                                         Dim strCriteria As String = clsExtended.IsDBStrNull(.Rows(intRow).Cells("EntityCode").Value)
                                         Dim stSubsidiaryCriteria As String = clsExtended.IsDBStrNull(.Rows(intRow).Cells("Entity").Value)
                                         Dim strVersionCriteria As String = clsExtended.IsDBStrNull(.Rows(intRow).Cells("Fin_CompareVer_Code").Value)
                                         Dim stVersion As String = clsExtended.IsDBStrNull(.Rows(intRow).Cells("Version").Value)
                                         If pclsTrxCompareCOABatch.gf_DeleteRecord(strCriteria, strVersionCriteria) Then
                                             If Not (clsExtended.gf_AuditTrialInsert(Me.Name, stVersion, "", "", "", "", "", "", stSubsidiaryCriteria, "", "", "", "", "", "Delete", True, "")) Then
-                                                Exit Sub
+                                                clsConnection.gf_RollbackTrans()
+                                                blnInTrans = False
+                                                Continue For
                                             End If
                                             ' The grid row is dropped only after both the delete
                                             ' and the audit entry succeed; a failed delete leaves
                                             ' the row visible and still ticked.
                                             .Rows.RemoveAt(intRow)
                                             clsConnection.gf_CommitTrans()
+                                            blnInTrans = False
                                         Else
                                             clsConnection.gf_RollbackTrans()
+                                            blnInTrans = False
                                         End If
                                     End If
                                 Next
@@ -139,6 +145,7 @@ Public Class Trx_Compare_DeleteCOA_Batch
             Me.Refresh()
             Exit Sub
         Catch ex As Exception
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
             Me.Cursor = Cursors.Default
             GlobalModule.SplashFrom.LoadingCircle1.Active = False
             If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
