@@ -136,6 +136,7 @@ Public Class Trx_Compare_Jr
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         If clsData.gf_CloseForm(mblnDirty) = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
+            Exit Sub
         End If
         mblnDirty = Modified.No
         blnDirty = False
