@@ -86,6 +86,7 @@ Public Class Trx_Compare_Map
 
         If clsData.gf_CloseForm(mblnDirty) = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+            Exit Sub
         End If
 
         mblnDirty = clsData.Modified.NO
