@@ -117,7 +117,8 @@ Partial Public Class Trx_Compare_Tool
             End If
 
         Catch ex As Exception
-
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region
