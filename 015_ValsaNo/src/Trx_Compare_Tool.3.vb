@@ -57,7 +57,7 @@ Partial Public Class Trx_Compare_Tool
                                 objfrmJr.Close()
                                 objfrmJr = Nothing
                             Catch ex As Exception
-
+                                gclsError.gf_ErrorHandler(ex)
                             End Try
                         End If
 
