@@ -49,9 +49,11 @@ Partial Public Class Trx_Compare_Tool
                             dgvL3EditAmtDetail(e.RowIndex, False)
                         End If
                         .Close()
+                        .Dispose()
                     End With
 
                 Catch ex As Exception
+                    gclsError.gf_ErrorHandler(ex)
                 End Try
             End If
 
@@ -70,6 +72,7 @@ Partial Public Class Trx_Compare_Tool
                     End With
 
                 Catch ex As Exception
+                    gclsError.gf_ErrorHandler(ex)
                 End Try
             End If
         End If
