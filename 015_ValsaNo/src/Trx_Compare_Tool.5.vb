@@ -60,6 +60,7 @@ Partial Public Class Trx_Compare_Tool
                 frmJournalAdjusted.Close()
                 frmJournalAdjusted = Nothing
             Catch ex As Exception
+                gclsError.gf_ErrorHandler(ex)
             End Try
         End If
 
@@ -87,6 +88,7 @@ Partial Public Class Trx_Compare_Tool
                 frmNote.Close()
                 frmNote = Nothing
             Catch ex As Exception
+                gclsError.gf_ErrorHandler(ex)
             End Try
         End If
 
