@@ -177,6 +177,7 @@ Partial Public Class Trx_Compare_Tool
         txtCode.Focus()
         ' The dirty flag is cleared after all control resets have run.
         mblnDirty = clsData.Modified.No
+        iDeleteDirty = clsData.Modified.No
         tabInfomation.SelectTab("tabpDetails")
     End Sub
 
