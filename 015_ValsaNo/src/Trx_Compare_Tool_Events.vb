@@ -125,7 +125,7 @@ Partial Public Class Trx_Compare_Tool
     Private Sub dgvTB_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvTB.CellClick
         If dgvTB.SelectedCells.Count <= 0 Then Exit Sub
         ' Column 4 acts as the remove button.
-        If e.ColumnIndex = 4 Then
+        If e.ColumnIndex = 4 AndAlso e.RowIndex <> -1 Then
             If FMergeBusiness.clsData.gf_RemoveTrans = Windows.Forms.DialogResult.Yes Then
 
                 ErrorProvider.Clear()
