@@ -84,6 +84,11 @@ Partial Public Class Trx_Edit_COAMapping
                 End If
             End With
         Catch ex As Exception
+            ' A failed retrieval leaves the loading flag set, so it is cleared here.
+            bIsLoadForm = False
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            Me.Cursor = Cursors.Default
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -96,41 +101,48 @@ Partial Public Class Trx_Edit_COAMapping
                     ' Set so the check-box handlers ignore changes made while the grid is
                     ' validated and saved.
                     bIsLoadForm = True
-                    ' With no mapping rows there is nothing to save, and no splash is shown.
-                    If dgvMapping.Rows.Count > 0 Then
-                        Me.Cursor = Cursors.WaitCursor
-                        Dim SplashThread As Threading.Thread = Nothing
-                        SplashThread = New Threading.Thread(AddressOf BackgroundProcessBar)
-                        SplashThread.Priority = Threading.ThreadPriority.Highest
-                        SplashThread.IsBackground = True
-                        SplashThread.Start()
-                        ' Checks run in this order: entity/period, refresh criteria, effective
-                        ' period, then the mapping grid. The first failure stops the save.
-                        If .gf_Validate(ErrorProvider, cboEntity, cboPeriod) = True Then
-                            If .gf_ValidateRefresh(ErrorProvider, cboTBType, tabEditCOA, cboMappingSort) = True Then
-                                If .gf_ValidateEffectiveCOA(ErrorProvider, cboEffectivePeriod, cboPeriod, cboEntity, txtEffectiveYear) = True Then
-                                    With pclsCommonCode
-                                        If .gf_Validate(ErrorProvider, sFinCode, dgvMapping, cboEntity, tabEditCOA, "TabCOAMapping", False, True, dtblMapping) = True Then
-                                            With pclsTrx_BatchImportMapping
-                                                If .gf_SaveRecord(ErrorProvider, cboEntity, cboPeriod, dtblMapping, btnMapAdd, cboEffectivePeriod, txtEffectiveYear, Me.Name) = True Then
-                                                    ' Reloads after a successful save so the grids show
-                                                    ' the stored mapping.
-                                                    Call objLookUpCommonDetailCommmon()
-                                                    gclsError.gf_ErrorHandler("UploadCOAMapComplete", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
-                                                End If
-                                            End With
-                                        End If
-                                    End With
+                    Try
+                        ' With no mapping rows there is nothing to save, and no splash is shown.
+                        If dgvMapping.Rows.Count > 0 Then
+                            Me.Cursor = Cursors.WaitCursor
+                            Dim SplashThread As Threading.Thread = Nothing
+                            SplashThread = New Threading.Thread(AddressOf BackgroundProcessBar)
+                            SplashThread.Priority = Threading.ThreadPriority.Highest
+                            SplashThread.IsBackground = True
+                            SplashThread.Start()
+                            ' Checks run in this order: entity/period, refresh criteria, effective
+                            ' period, then the mapping grid. The first failure stops the save.
+                            If .gf_Validate(ErrorProvider, cboEntity, cboPeriod) = True Then
+                                If .gf_ValidateRefresh(ErrorProvider, cboTBType, tabEditCOA, cboMappingSort) = True Then
+                                    If .gf_ValidateEffectiveCOA(ErrorProvider, cboEffectivePeriod, cboPeriod, cboEntity, txtEffectiveYear) = True Then
+                                        With pclsCommonCode
+                                            If .gf_Validate(ErrorProvider, sFinCode, dgvMapping, cboEntity, tabEditCOA, "TabCOAMapping", False, True, dtblMapping) = True Then
+                                                With pclsTrx_BatchImportMapping
+                                                    If .gf_SaveRecord(ErrorProvider, cboEntity, cboPeriod, dtblMapping, btnMapAdd, cboEffectivePeriod, txtEffectiveYear, Me.Name) = True Then
+                                                        ' Reloads after a successful save so the grids show
+                                                        ' the stored mapping.
+                                                        Call objLookUpCommonDetailCommmon()
+                                                        gclsError.gf_ErrorHandler("UploadCOAMapComplete", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
+                                                    End If
+                                                End With
+                                            End If
+                                        End With
+                                    End If
                                 End If
                             End If
+                            ' Reached whether or not validation passed, so the splash always stops
+                            ' once it has started.
+                            SplashFrom.LoadingCircle1.Active = False
+                            Me.Cursor = Cursors.Default
+                            Application.DoEvents()
                         End If
-                        ' Reached whether or not validation passed, so the splash always stops
-                        ' once it has started.
-                        SplashFrom.LoadingCircle1.Active = False
+                    Catch ex As Exception
+                        If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
                         Me.Cursor = Cursors.Default
-                        Application.DoEvents()
-                    End If
-                    bIsLoadForm = False
+                        gclsError.gf_ErrorHandler(ex)
+                    Finally
+                        bIsLoadForm = False
+                    End Try
                 End If
             End With
         End If
