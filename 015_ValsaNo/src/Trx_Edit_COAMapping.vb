@@ -313,6 +313,7 @@ Partial Public Class Trx_Edit_COAMapping
         End With
         txtCode.Focus()
         mblnDirty = FMergeBusiness.clsData.Modified.Add
+        iDeleteDirty = FMergeBusiness.clsData.Modified.None
         tabInfomation.SelectTab("tabpDetails")
     End Sub
 
