@@ -219,6 +219,7 @@ Public Class Trx_InvtranAsso_Batch
                             dgvDetails.ClearSelection()
 
                             blnLoadForm = False
+                            sBatchName = cboBatch.Text
 
                             ' chkShowAll.Checked = False above runs chkShowAll_CheckedChanged,
                             ' which marks the form modified. The dirty flag must therefore be set
@@ -528,8 +529,7 @@ Public Class Trx_InvtranAsso_Batch
                                                 ' One transaction per processing unit, which is
                                                 ' either a single row or a row plus every later
                                                 ' grouped row of the same investing company. It is
-                                                ' committed below or rolled back in one of the two
-                                                ' Else branches.
+                                                ' committed or rolled back below.
                                                 gf_BeginTrans()
                                                 ' Grouped rows take Item and Remark from the batch
                                                 ' defaults, not from the row. Every later row that
@@ -637,7 +637,7 @@ Public Class Trx_InvtranAsso_Batch
 
                                                     End If
 
-                                                    Item = .Rows(iRow).Cells("Item").Value : Remark = .Rows(iRow).Cells("Remark").Value
+                                                    Item = IsDBStrNull(.Rows(iRow).Cells("Item").Value) : Remark = IsDBStrNull(.Rows(iRow).Cells("Remark").Value)
                                                 End If
 
                                                 If InvTranNCICode.Length > 0 Then InvTranNCICode = InvTranNCICode.Remove(InvTranNCICode.Length - 1)
@@ -688,23 +688,26 @@ Public Class Trx_InvtranAsso_Batch
                                                     'Validate process
                                                     If blnIsError Then
                                                         StatusProgress(SelectBatchIndex, "")
-                                                        ' The commit comes before the balance check and
-                                                        ' before the journal form is loaded. An unbalanced
-                                                        ' result or a failure while creating the journal
-                                                        ' leaves this unit's aggregate codes, NCI values and
-                                                        ' batch processing committed.
-                                                        gf_CommitTrans()
+                                                        ' The commit comes after the balance check and
+                                                        ' before the journal form is loaded. A failure while
+                                                        ' creating the journal leaves this unit's aggregate
+                                                        ' codes, NCI values and batch processing committed.
 
                                                         'Retrieve Des Credit & Debit and then validate which account are equal occured that
                                                         'Forced to break while loop.
 
+                                                        dblCredit = 0 : dblDebit = 0
                                                         TotalBalance(dblCredit, dblDebit)
                                                         If dblCredit = 0 And dblDebit = 0 Then
+                                                            gf_CommitTrans()
                                                             StatusProgress(SelectBatchIndex, "No data to process")
                                                         Else
                                                             If IsDBNumberNull(dblCredit) <> IsDBNumberNull(dblDebit) Then
+                                                                gf_RollbackTrans()
                                                                 StatusProgress(SelectBatchIndex, resourcesError.GetString("TotalDebCreNotBalance")) : blnIsError = False
                                                                 Activate() : Application.DoEvents() : Me.BringToFront() : Activate()
+                                                            Else
+                                                                gf_CommitTrans()
                                                             End If
 
                                                             If blnIsError Then
