@@ -45,6 +45,9 @@ Partial Public Class Trx_SOCIEEntry
             mblnDirty = Modified.UnModified
             bIsLoadForm = False
         Catch ex As Exception
+            mblnDirty = Modified.UnModified
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
