@@ -266,6 +266,7 @@ Partial Public Class Trx_SOCIEEntry
                 End If
             End With
         Catch ex As Exception
+            bIsLoadForm = False
             Exit Try
         End Try
     End Sub
@@ -336,6 +337,7 @@ Partial Public Class Trx_SOCIEEntry
                 End If
             End With
         Catch ex As Exception
+            bIsLoadForm = False
             Exit Try
         End Try
     End Sub
