@@ -264,7 +264,7 @@ Public Class Trx_SOCIEEntryBatch
 
                     lngMessage = clsData.gf_NavigateRecord(Me.mblnDirty)
                     If lngMessage = MsgBoxResult.Yes Then
-                        If clsClass.gf_ValidateUserSecurities("CFDataEntryBatch", True) Then
+                        If clsClass.gf_ValidateUserSecurities("SOCIEBatch", True) Then
 
                             bResult1 = clsClass.gf_Validate(Me.ErrorProvider1, Me.cboPeriod, Me.cboGroup, Me.cboEntity, dgvDetails, Me.cboBatch, Me.cboSOCIETemptSource, "Save")
                             If bResult1 Then
