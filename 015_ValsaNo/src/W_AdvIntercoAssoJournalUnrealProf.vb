@@ -257,6 +257,7 @@ Public Class W_AdvIntercoAssoJournalUnrealProf
                 WizardStep0.IsCancel = True
 
                 ErrorProvider.SetError(txtTotalDebit, FMergeBusiness.clsError.resourcesError.GetString("DbCrBalance"))
+                WizardStep4.IsValidating = False
                 Exit Sub
             End If
 
@@ -284,7 +285,7 @@ Public Class W_AdvIntercoAssoJournalUnrealProf
                                 ' Zero means a group-level aggregate, the same rule the category
                                 ' lookup applies with > 0. Both branches differ only in the code
                                 ' and flag they pass.
-                                If .Rows(0).Item("AggregateEntityCode") = 0 Then
+                                If FMergeBusiness.clsExtended.IsDBNumberNull(.Rows(0).Item("AggregateEntityCode")) = 0 Then
                                     chkProcessGroup.Checked = True
                                     strGroupCode = CStr(dtbWAdvIntercoEliminationAsso.Rows(0).Item("AggregateGroupCode"))
 
@@ -342,7 +343,7 @@ Public Class W_AdvIntercoAssoJournalUnrealProf
                 assembly = System.Reflection.Assembly.Load(asblname)
                 Dim frm As Form = Nothing
                 ' With throwOnError True, a missing type throws instead of returning Nothing. The
-                ' Catch then ends the step without a message.
+                ' Catch then ends the step and shows the error.
                 Dim tt As Type = assembly.GetType(strAssembly & "." & strTable, True, True)
                 If tt Is Nothing = False Then
                     frm = DirectCast(Activator.CreateInstance(tt), Form)
@@ -356,6 +357,7 @@ Public Class W_AdvIntercoAssoJournalUnrealProf
 
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
     End Sub
@@ -372,7 +374,7 @@ Public Class W_AdvIntercoAssoJournalUnrealProf
         btnWorkingClickDetail()
     End Sub
     Private Sub btnWorkingClickDetail()
-        Dim Process_Background As Threading.Thread
+        Dim Process_Background As Threading.Thread = Nothing
         Try
             Dim blnAllowView As Boolean = FMergeBusiness.clsData.gf_ValidateViewOnlyForm("AdvInterCoRpt", FMergeBusiness.clsData.UserGroupId)
             If blnAllowView = True Then
@@ -406,6 +408,9 @@ Public Class W_AdvIntercoAssoJournalUnrealProf
                 Application.DoEvents()
             End If
         Catch ex As Exception
+            If Process_Background IsNot Nothing AndAlso Process_Background.IsAlive Then
+                Process_Background.Abort()
+            End If
             Cursor = Cursors.Default
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
