@@ -822,7 +822,7 @@ Public Class W_Batch_CashFlow_Simulation
     ''' <summary>
     ''' Any change to these controls marks the batch modified and clears the validation markers.
     ''' </summary>
-    Private Sub obj_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkIntercoCF6.CheckedChanged, chkIntercoCF5.CheckedChanged, chkIntercoCF4.CheckedChanged, chkIntercoCF3.CheckedChanged, chkIntercoCF2.CheckedChanged, chkIntercoCF1.CheckedChanged, chkIntercoCF8.CheckedChanged, chkIntercoCF7.CheckedChanged, chkIntercoCF9.CheckedChanged, txtImportLocation.TextChanged, chkHideVariance.CheckedChanged, chkExcludeErrorTrackingWS.CheckedChanged, cboMethod.TextChanged, cboLevel.TextChanged
+    Private Sub obj_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkIntercoCF6.CheckedChanged, chkIntercoCF5.CheckedChanged, chkIntercoCF4.CheckedChanged, chkIntercoCF3.CheckedChanged, chkIntercoCF2.CheckedChanged, chkIntercoCF1.CheckedChanged, chkIntercoCF8.CheckedChanged, chkIntercoCF7.CheckedChanged, chkIntercoCF9.CheckedChanged, txtImportLocation.TextChanged, chkHideVariance.CheckedChanged, chkHideSubEntityNoData.CheckedChanged, chkExcludeErrorTrackingWS.CheckedChanged, cboMethod.TextChanged, cboLevel.TextChanged
         Me.objError.Clear()
         mblnDirty = FMergeBusiness.clsData.Modified.Modified
     End Sub
