@@ -413,7 +413,7 @@ Partial Class W_CashFlow_Working
         Me.lblSummaryNonCash2.Name = "lblSummaryNonCash2"
         Me.lblSummaryNonCash2.Size = New System.Drawing.Size(387, 15)
         Me.lblSummaryNonCash2.TabIndex = 17
-        Me.lblSummaryNonCash2.Text = "Non-Cash, Finance & Investment (Income)/Expenses Items - Entity Data"
+        Me.lblSummaryNonCash2.Text = "Non-Cash, Finance && Investment (Income)/Expenses Items - Entity Data"
         '
         'txtSummaryNonCash1
         '
