@@ -118,6 +118,7 @@ Public Class clsWOCISubgroup
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             gf_WizardOCIDataInitialize = False
         End Try
     End Function
@@ -261,6 +262,7 @@ Public Class clsWOCISubgroup
             dgvJournal.DefaultCellStyle.WrapMode = DataGridViewTriState.True
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             gf_WizardOCIDataInitialize = False
         End Try
     End Function
