@@ -121,7 +121,7 @@ Public Class clsAuditAdjustmentTemplate
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
