@@ -122,13 +122,15 @@ Partial Public Class clsAutomationAdvIntercoElimination
                                         End If
                                         ' A row must also name an inventory item that is present
                                         ' in dtblInventory, matched by its stock code.
-                                        Dim Rows As DataRow() = dtblInventory.Select("Fin_Adv_StockCode = '" & sFin_Adv_StockCode & "'")
-                                        If Rows.Length = 0 Then
-                                            ps_ImportAdvIntercoEliminationExcelValidation_Error(tblErrorLog, "D", i + 1, 17, "", sOrWorksheetName, "")
-                                            ps_ImportAdvIntercoEliminationExcelValidation_Error(tblErrorLog, "E", i + 1, 17, "", sOrWorksheetName, "")
+                                        If bValidated = True Then
+                                            Dim Rows As DataRow() = dtblInventory.Select("Fin_Adv_StockCode = '" & sFin_Adv_StockCode & "'")
+                                            If Rows.Length = 0 Then
+                                                ps_ImportAdvIntercoEliminationExcelValidation_Error(tblErrorLog, "D", i + 1, 17, "", sOrWorksheetName, "")
+                                                ps_ImportAdvIntercoEliminationExcelValidation_Error(tblErrorLog, "E", i + 1, 17, "", sOrWorksheetName, "")
 
-                                            gf_ValidatedImportEntityInventoryExclusionExcel = False
-                                            bValidated = False
+                                                gf_ValidatedImportEntityInventoryExclusionExcel = False
+                                                bValidated = False
+                                            End If
                                         End If
 
                                     End If
