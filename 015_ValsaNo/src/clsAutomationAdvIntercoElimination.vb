@@ -87,6 +87,8 @@ Partial Public Class clsAutomationAdvIntercoElimination
                                                 ByRef dtblUserDefPercentage As DataTable, _
                                                 ByRef dtblAdjVarAcc As DataTable) As Boolean
 
+        Dim eclsXls As Excel.Application = Nothing
+        Dim ekWkb As Excel.Workbook = Nothing
         Try
             ' Set first so that a run reaching the end without any Exit Function returns True.
             gf_ImportAdvIntercoEliminationSetup = True
@@ -134,10 +136,10 @@ Partial Public Class clsAutomationAdvIntercoElimination
             blnAdjVarAccWsFound = False
 
             lngErrorCount = 0
-            ' lngErrorCount only holds the position of ".xls" here. The match is
-            ' case-sensitive and also hits ".xlsx". For example, "Setup" becomes "Setup.xls",
-            ' "Setup.xlsx" is left as is, and "SETUP.XLS" gets ".xls" appended.
-            lngErrorCount = strLocation.IndexOf(".xls")
+            ' lngErrorCount only holds the position of ".xls" here. The match ignores
+            ' case and also hits ".xlsx". For example, "Setup" becomes "Setup.xls", while
+            ' "Setup.xlsx" and "SETUP.XLS" are left as is.
+            lngErrorCount = strLocation.ToLower.IndexOf(".xls")
             If lngErrorCount = -1 Then
                 strLocation = strLocation & ".xls"
             End If
@@ -152,8 +154,7 @@ Partial Public Class clsAutomationAdvIntercoElimination
                 Exit Function
             End If
 
-            Dim eclsXls As New Excel.Application
-            Dim ekWkb As Excel.Workbook
+            eclsXls = New Excel.Application
             Dim ekWks As Excel.Worksheet
             ' Tells this hidden Excel instance to ignore requests from other applications, so
             ' a workbook the user opens elsewhere does not land in it.
@@ -311,6 +312,7 @@ Partial Public Class clsAutomationAdvIntercoElimination
 
             'kill Excel process when return in the middle
             clsExtended.gf_KillExcelProcess(eclsXls, ekWkb)
+            eclsXls = Nothing
 
             'Read all the record from AdvIntercoElimination worksheet and convert it into dataset
             If pclsAutomationCOA.gf_ExcelConnection(strLocation, _
@@ -642,6 +644,9 @@ Partial Public Class clsAutomationAdvIntercoElimination
         Catch ex As Exception
             ' Any exception, including one from the column setup or from opening the workbook,
             ' ends the import with False after showing its message.
+            If eclsXls IsNot Nothing Then
+                clsExtended.gf_KillExcelProcess(eclsXls, ekWkb)
+            End If
             gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
             gf_ImportAdvIntercoEliminationSetup = False
             Exit Function
