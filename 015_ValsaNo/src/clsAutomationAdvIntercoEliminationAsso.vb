@@ -148,9 +148,9 @@ Public Class clsAutomationAdvIntercoEliminationAsso
             blnEffectivePercentageWorksheet = False
 
             Dim iFindExtentionLoc2 As Integer = 0
-            ' IndexOf is case sensitive and matches ".xls" anywhere in the path. "book.xlsx" is
-            ' left as it is, while "book.XLS" becomes "book.XLS.xls".
-            iFindExtentionLoc2 = strLocation.IndexOf(".xls")
+            ' IndexOf ignores case and matches ".xls" anywhere in the path, so "book.xlsx" and
+            ' "book.XLS" are left as they are.
+            iFindExtentionLoc2 = strLocation.IndexOf(".xls", System.StringComparison.OrdinalIgnoreCase)
             If iFindExtentionLoc2 = -1 Then ' No more appending if already given
                 strLocation = strLocation & ".xls"
             End If
@@ -259,6 +259,7 @@ Public Class clsAutomationAdvIntercoEliminationAsso
 
             'Call function to close all excel and kill the excel process if still running
             Call FMergeBusiness.clsExtended.gf_KillExcelProcess(xlApp, xlWBook)
+            xlApp = Nothing
 
             'Covert to dataset By using OLEDB
             'Interco Worksheet
@@ -481,6 +482,8 @@ Public Class clsAutomationAdvIntercoEliminationAsso
         Catch ex As Exception
             'Fail to execute the following command then show the error message.
             gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
+            'Call function to close all excel and kill the excel process if still running
+            If xlApp IsNot Nothing Then Call FMergeBusiness.clsExtended.gf_KillExcelProcess(xlApp, xlWBook)
             'Return false when the execution is fail.
             gf_ImportAdvIntercoAssoEliminationSetup = False
         End Try
@@ -1468,18 +1471,21 @@ Public Class clsAutomationAdvIntercoEliminationAsso
 
             'Initialize the Main Info the Interco elimination setup
             If gf_InitializeExcelMain(txtIntercoDesc, cboInvestingCo, chkIsGroup, cboAggregate, ChkUnrealProfReminder, chkUnrealProfAutoReversal, chkUnrealProfReclassType, cboAllocateSegment, cboTaxRateCategory, txtUPRemarks, chkIncludeAssoOnEntOrEntRef, chkRevenueEntitySegment) = False Then
+                FMergeBusiness.clsExtended.gf_KillExcelProcess(xlApp, xlWBook)
                 gf_ExportTemplate = False
                 Exit Function
             End If
 
             'Initialize the Detail Info the Interco elimination setup
             If gf_InitializeExcelDetail(dgDetailEntry, dgCOASelect, dgCOAExclude, dgvEffectivePercentage) = False Then
+                FMergeBusiness.clsExtended.gf_KillExcelProcess(xlApp, xlWBook)
                 gf_ExportTemplate = False
                 Exit Function
             End If
 
             'Initialize the List for excel validation
             If gf_InitializeExcelList() = False Then
+                FMergeBusiness.clsExtended.gf_KillExcelProcess(xlApp, xlWBook)
                 gf_ExportTemplate = False
                 Exit Function
             End If
