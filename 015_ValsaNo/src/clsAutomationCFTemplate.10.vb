@@ -73,6 +73,7 @@ Partial Public Class clsAutomationCFTemplate
                     For iIndex As Integer = 0 To .Rows.Count - 1
 
                         sFinCashFlowTemplateCode = .Rows(iIndex)("Fin_CashFlow_Template_Code")
+                        sNotes = ""
                         ' An empty template code marks a row that has not been saved yet, so it is
                         ' inserted. Any other value is treated as an existing code to update.
                         If sFinCashFlowTemplateCode = "" Then 'insert
