@@ -542,7 +542,7 @@ Partial Public Class clsAutomationCFTemplate
             End With
 
             'Header
-            sSQLSTR = "SELECT HeaderCode, E.Description AS Header, TransactionHeaderCode, D.Description AS TransactionHeader " & _
+            sSQLSTR = "SELECT DISTINCT HeaderCode, E.Description AS Header, TransactionHeaderCode, D.Description AS TransactionHeader " & _
                "FROM M_CashFlow_MainCategory A WITH (NOLOCK) INNER JOIN M_CashFlow_SubCategory B WITH (NOLOCK) ON " & _
                "     A.Fin_MainCategoryCode = B.Fin_MainCategoryCode " & _
                 "     INNER JOIN M_CashFlow_TransactionHeaderDetail C WITH (NOLOCK) ON C.Fin_SubCategoryCode = B.Fin_SubCategoryCode " & _
@@ -553,8 +553,8 @@ Partial Public Class clsAutomationCFTemplate
 
             ' This list has no header code filter, so it covers both the movement and working
             ' capital transaction headers. The join runs through sub-categories, but no
-            ' sub-category column is selected and there is no DISTINCT. A transaction header
-            ' linked to three sub-categories therefore produces three identical rows.
+            ' sub-category column is selected, so DISTINCT keeps one row for a transaction
+            ' header linked to several sub-categories.
             ds.Dispose()
             ds = clsConnection.gf_ExecuteDataset(sSQLSTR)
 
