@@ -140,7 +140,7 @@ Partial Public Class clsAutomationCFTemplate
             wbTarget.Save()
             ' Excel is shut down on both the success and the error path.
             clsExtended.gf_KillExcelProcess(app, wbTarget)
-            Return False
+            Return True
         Catch ex As Exception
             app.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(app, wbTarget)
