@@ -11,6 +11,9 @@ Partial Public Class clsAutomationCFTemplate
 #Region " Import Functions " 
 
     Public Function gf_ImportCFTemplate(ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef txtDefaultLoc As FMerge_TextBox, ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef ProgressBar As System.Windows.Forms.ProgressBar, ByRef sFormName As String) As Boolean
+        Dim oldCI As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+        Dim obj_Excel As Microsoft.Office.Interop.Excel.Application = Nothing 'Excel Application
+        Dim objWB As Microsoft.Office.Interop.Excel.Workbook = Nothing 'Workbook
         Try
             gf_ImportCFTemplate = True
 
@@ -57,8 +60,6 @@ Partial Public Class clsAutomationCFTemplate
             Dim dtblNCIAcq As New DataTable
             Dim dtblWorkCapital As New DataTable
 
-            Dim obj_Excel As Microsoft.Office.Interop.Excel.Application 'Excel Application
-            Dim objWB As Microsoft.Office.Interop.Excel.Workbook 'Workbook
             Dim objWS As Microsoft.Office.Interop.Excel.Worksheet 'Worksheet
             Dim iMovementTotalRow As Integer
             Dim iTransferTotalRow As Integer
@@ -79,7 +80,6 @@ Partial Public Class clsAutomationCFTemplate
             Dim blnImportNCIAcqSuccessful As Boolean
             Dim blnImportWorkCapitalSuccessful As Boolean
 
-            Dim oldCI As System.Globalization.CultureInfo
             Dim strMsgCode As String
 
             Dim sFileName As Object
@@ -92,9 +92,8 @@ Partial Public Class clsAutomationCFTemplate
             iNCIAcqTotalRow = 0
             iWorkCapitalTotalRow = 0
 
-            ' From here on, number and date conversion in this thread follows en-US rules,
-            ' whatever the user's regional settings are.
-            oldCI = System.Threading.Thread.CurrentThread.CurrentCulture
+            ' Until the import returns, number and date conversion in this thread follows en-US
+            ' rules, whatever the user's regional settings are.
             System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
 
             sFileName = CType(txtDefaultLoc.Text.Trim, String)
@@ -236,6 +235,7 @@ Partial Public Class clsAutomationCFTemplate
             ' counts found above. No Interop objects stay open, so the exits below do no Excel
             ' cleanup.
             gf_KillExcelProcess(obj_Excel, objWB)
+            obj_Excel = Nothing
             ProgressBar.Increment(5)
             ' This lets the form repaint between the long synchronous steps of the import.
             System.Windows.Forms.Application.DoEvents()
@@ -539,6 +539,12 @@ Partial Public Class clsAutomationCFTemplate
             ' Any unexpected exception is shown to the user and the import reports False.
             gclsError.gf_ErrorHandler(ex.Message, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error, True)
             gf_ImportCFTemplate = False
+            If Not obj_Excel Is Nothing Then
+                obj_Excel.DisplayAlerts = False
+                gf_KillExcelProcess(obj_Excel, objWB)
+            End If
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = oldCI
         End Try
 
     End Function
