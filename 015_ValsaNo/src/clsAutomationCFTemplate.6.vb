@@ -377,6 +377,7 @@ Partial Public Class clsAutomationCFTemplate
 
             appExcel.DisplayAlerts = True
             gf_KillExcelProcess(appExcel, clsBook)
+            gf_ExportErrorWorkSheet = True
 
         Catch ex As Exception
 
