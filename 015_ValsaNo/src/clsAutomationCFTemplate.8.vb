@@ -117,7 +117,10 @@ Partial Public Class clsAutomationCFTemplate
                 End If
             End With
 
+            gf_RetrieveRecords = True
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_RetrieveRecords = False
         End Try
 
     End Function
