@@ -107,6 +107,8 @@ Partial Public Class clsAutomationCFTemplate
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedCFTrf = False
         End Try
     End Function
@@ -222,6 +224,8 @@ Partial Public Class clsAutomationCFTemplate
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedCFNonCash = False
         End Try
     End Function
@@ -327,6 +331,8 @@ Partial Public Class clsAutomationCFTemplate
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedCFNCIAcq = False
         End Try
     End Function
@@ -417,6 +423,8 @@ Partial Public Class clsAutomationCFTemplate
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedCFHeaderWorkCap = False
         End Try
     End Function
