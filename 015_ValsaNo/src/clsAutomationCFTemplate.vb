@@ -161,7 +161,7 @@ Partial Public Class clsAutomationCFTemplate
         Dim strExcelFileName As String
         Dim strGroupDesEntityDec As String
         Dim strGroupCodeEntityCode As String
-        Dim ReportViewer As Microsoft.Reporting.WinForms.ReportViewer
+        Dim ReportViewer As Microsoft.Reporting.WinForms.ReportViewer = Nothing
 
         Try
             ' Starts as True; every failure path below sets it to False.
@@ -270,6 +270,8 @@ Partial Public Class clsAutomationCFTemplate
             End If
             gclsError.gf_ErrorHandler(strExMess, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
             gf_ExportCFTemplate = False
+        Finally
+            If ReportViewer IsNot Nothing Then ReportViewer.Dispose()
         End Try
     End Function
 
