@@ -357,7 +357,8 @@ Partial Public Class clsAutomationIntercoElimination
                 End If
             End With
         Catch ex As Exception
-            ' Errors are not logged here. The caller only sees False, the same as for "not found".
+            ' Errors are logged here. The caller only sees False, the same as for "not found".
+            gclsError.gf_ErrorHandler(ex, False)
             gf_ValidatedSegmentAllocation = False
             Exit Function
         End Try
@@ -438,9 +439,9 @@ Partial Public Class clsAutomationIntercoElimination
                         With .Tables(0)
                             If .Rows.Count > 0 Then
                                 gf_ValidatedSegmentAllocationAdjVarCode = True
-                                ' sEntityCode is ByRef and is overwritten with the matched code,
+                                ' The matched code is returned in sSegmentAllocationAdjVarCode,
                                 ' so on success the caller gets 999999991 back for the 'ADJ' row.
-                                sEntityCode = .Rows(0).Item("Fin_Entity_Main_Code")
+                                sSegmentAllocationAdjVarCode = .Rows(0).Item("Fin_Entity_Main_Code")
                             Else
                                 '-- error message : You are only allowed to selected " + <value-of-entity> + " or <value-of-industries-'ADJ'> for this field
                                 sMsg = "Based on setup, you are only allowed to selected """ & sEntity & """ or ""Adjustment"" for this field"
@@ -498,6 +499,7 @@ Partial Public Class clsAutomationIntercoElimination
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             gf_ValidatedCOA = False
             Exit Function
 
