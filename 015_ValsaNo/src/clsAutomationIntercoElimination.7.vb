@@ -72,18 +72,21 @@ Partial Public Class clsAutomationIntercoElimination
                 ' No message is shown here; the init functions swallow their own errors and only
                 ' report False.
                 gf_ExportTemplate = False
+                gf_KillExcelProcess(xlexcel, xlWorkBook)
                 Exit Function
             End If
 
             'Initialize Detail table
             If Not gf_InitializeExcelDetail(dgDetailEntry, dgCOASelect, dgCOALedger, dgCOAExclude, dgCOAJournal) Then
                 gf_ExportTemplate = False
+                gf_KillExcelProcess(xlexcel, xlWorkBook)
                 Exit Function
             End If
 
             'Initialize List table
             If Not gf_InitializeExcelList() Then
                 gf_ExportTemplate = False
+                gf_KillExcelProcess(xlexcel, xlWorkBook)
                 Exit Function
             End If
 
