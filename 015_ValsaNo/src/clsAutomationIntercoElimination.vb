@@ -105,6 +105,9 @@ Partial Public Class clsAutomationIntercoElimination
                                                ByRef dtblControlLedgerAcc As DataTable, ByRef dtblEntityAccExclusion As DataTable, _
                                                ByRef dtblAdjVarAcc As DataTable) As Boolean
 
+        Dim lclsApplication As Excel.ApplicationClass = Nothing
+        Dim lclsBookWorkBook As Excel.Workbook = Nothing
+
         Try
             ' Assigning to the function name sets the result used when the end is reached with no
             ' failure. Every failure path returns False explicitly.
@@ -159,9 +162,9 @@ Partial Public Class clsAutomationIntercoElimination
                 Return False
             End If
 
-            Dim lclsApplication As New Excel.ApplicationClass
+            lclsApplication = New Excel.ApplicationClass
             lclsApplication.IgnoreRemoteRequests = True
-            Dim lclsBookWorkBook As Excel.Workbook = lclsApplication.Workbooks.Open(strLocation)
+            lclsBookWorkBook = lclsApplication.Workbooks.Open(strLocation)
             Dim lclsWorksheet As Excel.Worksheet
             ' Sheet names are compared case-insensitively. Only these six sheets are required
             ' here; the list sheets named at the top of the class are not checked.
@@ -242,6 +245,7 @@ Partial Public Class clsAutomationIntercoElimination
             pclsAutomationCOA.gf_DeleteErrorWs(lclsApplication, lclsBookWorkBook, lclsWorksheet, strLocation, strErrorWsNme)
 
             Call gf_KillExcelProcess(lclsApplication, lclsBookWorkBook)
+            lclsApplication = Nothing
 
             ' Unlike the sheets below, a False from this connection has no Else and does not
             ' return. The empty dataset then gives a zero row count, and the run stops at the
@@ -496,6 +500,7 @@ Partial Public Class clsAutomationIntercoElimination
             End If
 
         Catch ex As Exception
+            If lclsApplication IsNot Nothing Then Call gf_KillExcelProcess(lclsApplication, lclsBookWorkBook)
             gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error, True)
             Return False
         End Try
