@@ -269,6 +269,7 @@ Partial Public Class clsAutomationIntercoOffset
 
         Catch ex As Exception
             gf_ValidatedCOA = False
+            gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
 
