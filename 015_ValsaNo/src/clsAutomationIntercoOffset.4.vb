@@ -209,10 +209,8 @@ Partial Public Class clsAutomationIntercoOffset
             dsDataSet = Nothing
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
-            ' Nothing becomes 0 for a Decimal result, so on failure the caller subtracts zero,
-            ' just as when no earlier data exists.
-            Return Nothing
+            ' The error is passed to the caller, which logs it and reports failure.
+            Throw
         End Try
 
     End Function
@@ -330,6 +328,7 @@ Partial Public Class clsAutomationIntercoOffset
             dsDataSet = Nothing
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             Return False
         End Try
 
