@@ -104,11 +104,14 @@ Partial Public Class clsAutomationSOCIETemplate
             m_xlApp.DisplayAlerts = False
             m_xlWb.Save()
             gf_KillExcelProcess(m_xlApp, m_xlWb)
+            gf_ChangeWorksheetName = True
 
         Catch ex As Exception
             ' On failure the workbook is closed without saving any of the renames.
+            gf_ChangeWorksheetName = False
             m_xlApp.DisplayAlerts = False
             gf_KillExcelProcess(m_xlApp, m_xlWb)
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
