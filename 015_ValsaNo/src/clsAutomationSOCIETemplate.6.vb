@@ -131,6 +131,7 @@ Partial Public Class clsAutomationSOCIETemplate
             End With
         Catch ex As Exception
             ' An exception makes the function return False without adding any row to tblErrorLog.
+            gclsError.gf_ErrorHandler(ex, False)
             pf_ImportTransferExcelValidation = False
         End Try
     End Function
