@@ -455,8 +455,8 @@ Partial Public Class clsAutomationSOCIETemplate
     ''' <summary>
     ''' True only when one M_SOCIE_MainCategory row in the current group matches both code and
     ''' description. sReturnMsg doubles as the output: the Fin code on success, the error text on
-    ''' failure. If an exception occurs or the query returns no table, the result is False and
-    ''' sReturnMsg is left unchanged.
+    ''' failure. An exception gives False with its message in sReturnMsg; a query that returns no
+    ''' table gives False and leaves sReturnMsg unchanged.
     ''' </summary>
     Private Function gf_ValidatedSOCIEMainCat(ByRef sCode As String, ByRef sDesc As String, ByRef sReturnMsg As String, ByRef iErrorType As Integer) As Boolean
 
@@ -500,6 +500,8 @@ Partial Public Class clsAutomationSOCIETemplate
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedSOCIEMainCat = False
         End Try
 
@@ -622,6 +624,8 @@ Partial Public Class clsAutomationSOCIETemplate
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedSOCIESubCat = False
         End Try
 
