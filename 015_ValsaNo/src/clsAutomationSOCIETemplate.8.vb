@@ -390,6 +390,8 @@ Partial Public Class clsAutomationSOCIETemplate
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedSOCIEMainTranx = False
         End Try
     End Function
