@@ -138,6 +138,7 @@ Partial Public Class clsAutomationSOCIETemplate
                 If .Rows.Count > 0 Then
                     For iRowCount As Integer = 0 To .Rows.Count - 1
                         Dim strFinTemplateCode As String = .Rows(iRowCount).Item("Fin_SOCIE_Template_Code")
+                        lsOldData = ""
 
                         ' An empty template code marks a new template. Any other value is treated
                         ' as an existing template to update.
@@ -410,7 +411,7 @@ Partial Public Class clsAutomationSOCIETemplate
 
                         'Execute Store Procedure
                         clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, lsSQL, sqlParam_SOCIETemplate_Code, _
-                                                            sqlParam_Fin_DR_COA_Code, sqlParam_Fin_CR_COA_Code, sqlParam_Amount)
+                                                            sqlParam_Fin_SOCIE_Tranx_Sub_Code, sqlParam_Fin_DR_COA_Code, sqlParam_Fin_CR_COA_Code, sqlParam_Amount)
                     Next
                 End If
             End If
