@@ -270,10 +270,9 @@ Partial Public Class clsBatchCashFlowExtra
                 End If
             End With
         Catch ex As Exception
-            ' A failed lookup returns 0, so the caller carries on and the movement equals the full
-            ' YTD amount.
-            gclsError.gf_ErrorHandler(ex, False)
-            gf_RetrieveCFMovPreviousYTD = 0
+            ' A failed lookup is passed on to the caller, which then returns False instead of
+            ' storing the full YTD amount as the movement.
+            Throw
         End Try
     End Function
 #End Region
