@@ -70,9 +70,9 @@ Partial Public Class clsBatchCashFlowExtra
                             ' The first row carries the batch-wide settings; every row also
                             ' carries one entity's file name.
                             cboBatch.Text = CType(dsCashFlowExtra.Tables(0).Rows(0).Item("BatchName"), String)
-                            txtLocation.Text = IsDBStrNull(Trim(CType(dsCashFlowExtra.Tables(0).Rows(0).Item("DefaultDirectory"), String)))
-                            iExportoption = IsDBNumberNothing(Trim(CType(dsCashFlowExtra.Tables(0).Rows(0).Item("ExportOption"), String)))
-                            iImportOption = IsDBNumberNothing(Trim(CType(dsCashFlowExtra.Tables(0).Rows(0).Item("ImportOption"), String)))
+                            txtLocation.Text = Trim(IsDBStrNull(dsCashFlowExtra.Tables(0).Rows(0).Item("DefaultDirectory")))
+                            iExportoption = IsDBNumberNothing(Trim(IsDBStrNull(dsCashFlowExtra.Tables(0).Rows(0).Item("ExportOption"))))
+                            iImportOption = IsDBNumberNothing(Trim(IsDBStrNull(dsCashFlowExtra.Tables(0).Rows(0).Item("ImportOption"))))
 
                             ' The option combos are positioned by parameter ID rather than by
                             ' display text.
@@ -116,7 +116,7 @@ Partial Public Class clsBatchCashFlowExtra
 
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
