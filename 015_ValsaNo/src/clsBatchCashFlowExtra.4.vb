@@ -9,8 +9,8 @@ Partial Public Class clsBatchCashFlowExtra
 
     ''' <summary>
     ''' Fills the eight export tables in dsExport for one entity or group and period. Returns False
-    ''' on any failure. sErrorMsg is set only when the procedure returns the wrong number of result
-    ''' sets. Other exceptions return False with sErrorMsg unchanged.
+    ''' on any failure. sErrorMsg is set when the procedure returns the wrong number of result
+    ''' sets, and to the exception message when any other exception occurs.
     ''' </summary>
     Private Function gf_InitializeExcel(ByRef dsExport As DataSet, ByRef sEntityCode As String, ByRef blnEntityIsGroup As Boolean, _
                                         ByRef sExportOption As String, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
@@ -96,7 +96,7 @@ Partial Public Class clsBatchCashFlowExtra
                             If iCount = 7 Then .Tables(iCount).TableName = "ManualEntity"
                         Next
                     Else
-                        ' This is the only place that sets sErrorMsg.
+                        ' sErrorMsg is set here for a wrong number of result sets.
                         sErrorMsg = "Error occur while rerieve export data"
                         blnResult = False
                         Exit Try
@@ -165,7 +165,8 @@ Partial Public Class clsBatchCashFlowExtra
             'Get Manual Entity
             Call ps_InitializeManualExportData(dsAllData, "ManualEntity", dtblManualEntity)
         Catch ex As Exception
-            ' The exception is discarded. Callers can only tell that the export failed, not why.
+            ' The exception message is passed back so callers can tell why the export failed.
+            sErrorMsg = ex.Message
             blnResult = False
         End Try
 
