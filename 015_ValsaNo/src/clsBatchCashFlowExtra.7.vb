@@ -266,6 +266,7 @@ Partial Public Class clsBatchCashFlowExtra
         Catch ex As Exception
             ' Any exception, including one thrown while logging, ends validation with False.
             ' Entries already added to tblErrorLog stay there, so the log can be partial.
+            pclsAutomationCFTemplate.ps_ImportCFTempExcelValidation_Error(tblErrorLog, "A", 0, 9, ex.Message, sOriWorksheetName)
             pf_ImportMvGrpExcelValidation = False
         End Try
     End Function
