@@ -214,6 +214,7 @@ Partial Public Class clsBatchCashFlowExtra
             ' Any exception ends the whole check, so rows after the failing one are never
             ' validated. Errors already written to tblErrorLog stay there. A column missing from
             ' the sheet raises here, because DataRow.Item throws for an unknown column name.
+            Call pclsAutomationCFTemplate.ps_ImportCFTempExcelValidation_Error(tblErrorLog, "A", CStr(0), CStr(9), ex.Message, sOriWorksheetName)
             pf_ImportTrfExcelValidation = False
         End Try
     End Function
@@ -324,6 +325,7 @@ Partial Public Class clsBatchCashFlowExtra
             End With
 
         Catch ex As Exception
+            Call pclsAutomationCFTemplate.ps_ImportCFTempExcelValidation_Error(tblErrorLog, "A", CStr(0), CStr(9), ex.Message, sOriWorksheetName)
             pf_ImportManualExcelValidation = False
         End Try
     End Function
