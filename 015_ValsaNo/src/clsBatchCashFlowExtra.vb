@@ -207,6 +207,7 @@ Partial Public Class clsBatchCashFlowExtra
             dgvSummary.RowHeadersVisible = False
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
