@@ -107,7 +107,7 @@ Public Class clsBatchForexMovement
             Return True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
-            Return True
+            Return False
         End Try
 
     End Function
@@ -210,9 +210,10 @@ Public Class clsBatchForexMovement
                 Next
                 .RowHeadersVisible = False
             End With
-
+            Return True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            Return False
         End Try
 
 
@@ -690,7 +691,8 @@ Public Class clsBatchForexMovement
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            Return False
         End Try
     End Function
     ''' <summary>
@@ -1030,7 +1032,8 @@ Public Class clsBatchForexMovement
                     End If
                 Next
             Catch ex As Exception
-                FMergeBusiness.clsExtended.gf_KillExcelProcess(xlsApp, xlsWB)
+                ' The outer handler reports the error and closes Excel.
+                Throw
             End Try
 
             Dim dtExport As New DataTable
