@@ -69,7 +69,7 @@ Public Class clsBatchOtherIncome_Forex
             .Columns.Insert(1, New FMerge_DataGridViewEntry.LookupColumn)
             .Columns(1).HeaderText = "Entity"
             .Columns(1).Tag = "Fin_Entity_Main_Code"
-            .Columns(1).Width = Len(.Columns(1).HeaderText) * 1
+            .Columns(1).Width = Len(.Columns(1).HeaderText) * 30
             .Columns(1).Name = "Entity"
 
             .Columns.RemoveAt(3)
