@@ -145,6 +145,7 @@ Public Class clsBatchRptAdvIntercoDetails
             dgvSummary.RowHeadersVisible = False
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
     Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef strBatchName As String, ByRef txtLocation As FMerge_TextBox, ByRef cboType As FMerge_LookUp, ByRef numTracehold As FMerge_NumberBox, ByRef sFormName As String) As Boolean
@@ -388,6 +389,8 @@ Public Class clsBatchRptAdvIntercoDetails
             End With
             'End Show All data
         Catch ex As Exception
+            bBatchValidate = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
     Public Function gf_ProcessData(ByRef cboEntity As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef cboType As FMerge_LookUp, ByRef numTracehold As Double, _
@@ -460,6 +463,8 @@ Public Class clsBatchRptAdvIntercoDetails
 
     Public Function gf_ProcessReport(ByRef lDataSet As DataSet, ByRef cboEntity As FMerge_LookUp, ByRef sLocation As String, ByRef cboType As FMerge_LookUp, ByRef cboPeriod As FMerge_LookUp, ByRef blnContinue As Boolean, ByRef sErrorMsg As String) As Boolean
         Dim lErrorException As Exception
+        Dim objExcel As Microsoft.Office.Interop.Excel.Application = Nothing
+        Dim appWorkbook As Excel.Workbook = Nothing
         Try
 
             Dim objReportViewer As ReportViewer
@@ -471,8 +476,6 @@ Public Class clsBatchRptAdvIntercoDetails
             Dim sTitle As String
             Dim sSubTitle As String
             Dim sPath As String
-            Dim objExcel As Microsoft.Office.Interop.Excel.Application
-            Dim appWorkbook As Excel.Workbook
             Dim appWorksheet As Excel.Worksheet
             Dim aSuffix(6) As String
             Dim oTransactionTypeText As String
@@ -559,7 +562,8 @@ Public Class clsBatchRptAdvIntercoDetails
                             appWorksheet.Range("A5").EntireRow.Delete()
                         Next
                     Catch ex As Exception
-                        gf_KillExcelProcess(objExcel, appWorkbook)
+                        ' The outer handler reports the error and closes Excel.
+                        Throw
                     End Try
 
                     ' Sheet 1 is selected again, since the loop left the last sheet active.
@@ -590,6 +594,7 @@ Public Class clsBatchRptAdvIntercoDetails
             gf_ProcessReport = True
 
         Catch lErrorException
+            If Not objExcel Is Nothing Then gf_KillExcelProcess(objExcel, appWorkbook)
             sErrorMsg = lErrorException.Message
             ' The locked-file text is replaced with a shorter message only when both phrases
             ' appear.
