@@ -412,14 +412,13 @@ Public Class Trx_OtherComprehensiveIcomeTemplate
                         Application.DoEvents()
                         SplashFrom.LoadingCircle1.Active = False
                         Application.DoEvents()
-
-                        ' This runs whether or not gf_SaveRecord succeeded, so after a failed save
-                        ' the form is no longer marked dirty.
-                        mblnDirty = clsData.Modified.No
                     End If
                 End If
             End With
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -467,9 +466,9 @@ Public Class Trx_OtherComprehensiveIcomeTemplate
                     Exit Sub
                 End If
 
-                If pclsOthersComprehensiveIncome.gf_Validate(Me.dgvDetails, Me.txtTotalForex, Me.txtTotalLocal, Me.txtTotalLocalTax, Me.cboEntity, Me.cboInvestingCo, ErrorProvider, Nothing, Nothing, Me.cboPercentageOfShareholding, Me.chkIsGroup, Nothing, True, IIf(sFinJournalTemplateCode = "", 0, sFinJournalTemplateCode), "") = False Then
+                If pclsOthersComprehensiveIncome.gf_Validate(Me.dgvDetails, Me.txtTotalForex, Me.txtTotalLocal, Me.txtTotalMI, Me.cboEntity, Me.cboInvestingCo, ErrorProvider, Nothing, Nothing, Me.cboPercentageOfShareholding, Me.chkIsGroup, Nothing, True, IIf(sFinJournalTemplateCode = "", 0, sFinJournalTemplateCode), "") = False Then
                     Exit Sub
-                Else
+                ElseIf .gf_Validate(Me.ErrorProvider, Me.txtCode, Me.txtDescription, IIf(sFinJournalTemplateCode = "", 0, sFinJournalTemplateCode)) = True Then
 
                     If .gf_SaveRecord(sFinJournalTemplateCode, Me.dgvDetails, Me.cboEntity, Me.cboInvestingCo, Me.txtDescription, Me.txtRemarks, Me.txtCode, Me.txtAggregate, Me.cboPercentageOfShareholding, Me.chkIsGroup, Me.Name) = True Then
                         .gf_ClearForm(Me)
@@ -496,9 +495,9 @@ Public Class Trx_OtherComprehensiveIcomeTemplate
                     Exit Sub
                 End If
 
-                If pclsOthersComprehensiveIncome.gf_Validate(Me.dgvDetails, Me.txtTotalForex, Me.txtTotalLocal, Me.txtTotalLocalTax, Me.cboEntity, Me.cboInvestingCo, ErrorProvider, Nothing, Nothing, Me.cboPercentageOfShareholding, Me.chkIsGroup, Nothing, True, IIf(sFinJournalTemplateCode = "", 0, sFinJournalTemplateCode), "") = False Then
+                If pclsOthersComprehensiveIncome.gf_Validate(Me.dgvDetails, Me.txtTotalForex, Me.txtTotalLocal, Me.txtTotalMI, Me.cboEntity, Me.cboInvestingCo, ErrorProvider, Nothing, Nothing, Me.cboPercentageOfShareholding, Me.chkIsGroup, Nothing, True, IIf(sFinJournalTemplateCode = "", 0, sFinJournalTemplateCode), "") = False Then
                     Exit Sub
-                Else
+                ElseIf .gf_Validate(Me.ErrorProvider, Me.txtCode, Me.txtDescription, IIf(sFinJournalTemplateCode = "", 0, sFinJournalTemplateCode)) = True Then
 
                     If .gf_SaveRecord(sFinJournalTemplateCode, Me.dgvDetails, Me.cboEntity, Me.cboInvestingCo, Me.txtDescription, Me.txtRemarks, Me.txtCode, Me.txtAggregate, Me.cboPercentageOfShareholding, Me.chkIsGroup, Me.Name) = True Then
                         .gf_ClearForm(Me)
