@@ -158,6 +158,7 @@ Public Class Trx_OthersComprehensiveIcome
 
     Private Sub cboEntity_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboEntity.Validated
         Dim i As Integer
+        Dim blnDirty As clsData.Modified = mblnDirty
 
         With Me.dgvDetails
             For i = 0 To .RowCount - 2
@@ -176,9 +177,9 @@ Public Class Trx_OthersComprehensiveIcome
             End With
         End With
 
-        ' The flag is reset after the loop, so CellValueChanged events raised by the recalculation
-        ' do not leave the form marked as modified.
-        mblnDirty = clsData.Modified.No
+        ' The flag is put back after the loop, so CellValueChanged events raised by the recalculation
+        ' do not change whether the form is marked as modified.
+        mblnDirty = blnDirty
     End Sub
 
     Private Sub cboEntityDetailDataBinding(ByRef cboLookup As DrateTix.FMerge_LookUp)
@@ -433,7 +434,7 @@ Public Class Trx_OthersComprehensiveIcome
         End If
     End Sub
 
-    Private Sub RetrieveFormData()
+    Private Function RetrieveFormData() As Boolean
         Dim blnRetCode As Boolean
 
         Try
@@ -451,7 +452,8 @@ Public Class Trx_OthersComprehensiveIcome
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
         End Try
-    End Sub
+        RetrieveFormData = blnRetCode
+    End Function
 
     Private Sub DataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
                     Handles txtAggregate.TextChanged, txtRemarks.TextChanged
@@ -630,12 +632,13 @@ Public Class Trx_OthersComprehensiveIcome
                         System.Windows.Forms.Application.DoEvents()
                         SplashFrom.LoadingCircle1.Active = False
                         System.Windows.Forms.Application.DoEvents()
-
-                        mblnDirty = clsData.Modified.No
                     End If
                 End If
             End With
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -737,8 +740,12 @@ Public Class Trx_OthersComprehensiveIcome
             ' iCurRow changes only after the record is retrieved. An exception is reported and
             ' leaves the position where it was.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinCode
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
 
                 mblnDirty = clsData.Modified.No
                 iCurRow = iCurRow - 1
@@ -752,8 +759,12 @@ Public Class Trx_OthersComprehensiveIcome
         Try
             ' The last summary row is the upper bound. On the last row, Down does nothing.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
+                Dim sPrevCode As String = sFinCode
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
 
                 mblnDirty = clsData.Modified.No
                 iCurRow = iCurRow + 1
