@@ -176,6 +176,7 @@ Public Class Trx_OCIDescription
 
 #Region "Navigation of Records"
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinOtherDescriptionCode
         Try
             If iCurRow > 0 Then
                 ' Column 0 of the summary grid holds the record code used for retrieval.
@@ -184,15 +185,17 @@ Public Class Trx_OCIDescription
                 ' Setting the control text above can raise DataTextChanged, which marks the form
                 ' dirty, so the flag is reset after loading.
                 mblnDirty = clsData.Modified.No
-                ' iCurRow moves only after the load returns; if it throws, the position stays
-                ' where it was.
+                ' iCurRow moves only after the load returns; if it throws, the position and the
+                ' code stay where they were.
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            sFinOtherDescriptionCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinOtherDescriptionCode
         Try
             ' The last row has index Count - 1, so Down stops there and Up stops at row 0.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
@@ -202,6 +205,7 @@ Public Class Trx_OCIDescription
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            sFinOtherDescriptionCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
