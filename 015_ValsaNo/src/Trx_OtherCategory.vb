@@ -230,10 +230,10 @@ Public Class Trx_OtherCategory
         '---------------------------
         'Purpose: Allow User to navigate UP in Form but within the filter view
         '---------------------------
+        Dim sPrevCode As String = sFinOtherCategoryCode
         Try
             ' Does nothing on the first row. iCurRow changes only after RetrieveFormData returns,
-            ' so an exception leaves it on the old row, even though the code field is already
-            ' updated.
+            ' so an exception leaves it on the old row, and the code field is put back.
             If iCurRow > 0 Then
 
                 sFinOtherCategoryCode = Me.dgvSummary.dgvData.Rows.Item(iCurRow - 1).Cells(0).Value   'Read the new category code from the record
@@ -243,8 +243,8 @@ Public Class Trx_OtherCategory
             End If
 
         Catch ex As Exception
+            sFinOtherCategoryCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
-            'Since the field does not bound to database but it will still be updated even it is emty, hence this error will not get out
         End Try
     End Sub
 
@@ -252,9 +252,10 @@ Public Class Trx_OtherCategory
         '---------------------------
         'Purpose: Allow User to navigate DOWN in Form but within the filter view
         '---------------------------
+        Dim sPrevCode As String = sFinOtherCategoryCode
         Try
-            ' Does nothing on the last row; a failed load is reported and iCurRow stays put, as
-            ' in NavigateUp.
+            ' Does nothing on the last row; a failed load is reported and iCurRow and the code
+            ' stay put, as in NavigateUp.
             If iCurRow < Me.dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinOtherCategoryCode = Me.dgvSummary.dgvData.Rows.Item(iCurRow + 1).Cells(0).Value   'Read the new category code from the record
                 RetrieveFormData(sFinOtherCategoryCode)                   'Call Function that would update whole form
@@ -263,8 +264,8 @@ Public Class Trx_OtherCategory
             End If
 
         Catch ex As Exception
+            sFinOtherCategoryCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
-            'Since the field does not bound to database but it will still be updated even it is emty, hence this error will not get out
         End Try
     End Sub
 
