@@ -286,6 +286,7 @@ Public Class W_BatchOCI_AssociateForex
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             Exit Sub
         Finally
         End Try
@@ -309,6 +310,7 @@ Public Class W_BatchOCI_AssociateForex
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             Exit Sub
         Finally
         End Try
