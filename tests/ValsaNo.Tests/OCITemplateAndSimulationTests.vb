@@ -2,7 +2,8 @@ Imports DrateTix
 
 ''' <summary>
 ''' Checks that run before anything reaches the database: the OCI template header before saving, and
-''' the result of a cash flow simulation before its workbook is made.
+''' the result of a cash flow simulation before its workbook is made; and the OCI entry screen's
+''' record state when its entity box is left or a record fails to load.
 ''' </summary>
 Public Class OCITemplateAndSimulationTests
 
@@ -30,6 +31,40 @@ Public Class OCITemplateAndSimulationTests
 
         Assert.False(blnContinue)
         Assert.Equal("No data to process.", sError)
+    End Sub
+
+    ''' <summary>
+    ''' Leaving the entity box recalculates the amounts and keeps unsaved edits marked.
+    ''' </summary>
+    <Fact>
+    Public Sub OCIEntryKeepsUnsavedEditsMarkedWhenTheEntityBoxIsLeft()
+        Using frm As New ValsaNo.Trx_OthersComprehensiveIcome
+            frm.mblnDirty = FMergeBusiness.clsData.Modified.Yes
+
+            GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm.Controls.Find("cboEntity", True)(0), New Object() {EventArgs.Empty})
+
+            Assert.Equal(FMergeBusiness.clsData.Modified.Yes, frm.mblnDirty)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Down onto a record that cannot be loaded stays on the record shown, code and row alike.
+    ''' </summary>
+    <Fact>
+    Public Sub OCIEntryStaysOnTheShownRecordWhenTheNextOneFailsToLoad()
+        Using frm As New ValsaNo.Trx_OthersComprehensiveIcome, closer As New MessageBoxCloser
+            Dim dgvSummary As FMerge_DataGridView_Ext = frm.Controls.Find("dgvSummary", True)(0)
+            dgvSummary.dgvData.Columns.Add("Fin_OCICode", "Fin_OCICode")
+            dgvSummary.dgvData.Rows.Add("1")
+            dgvSummary.dgvData.Rows.Add("2")
+            frm.sFinCode = "1"
+            frm.iCurRow = 0
+
+            frm.GetType().GetMethod("tlbBsForm_ToolBarbtnDown_Click", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, Nothing)
+
+            Assert.Equal("1", frm.sFinCode)
+            Assert.Equal(0, frm.iCurRow)
+        End Using
     End Sub
 
 End Class
