@@ -72,7 +72,10 @@ Public Class Trx_DataExtractExport_Consol_Sgmt
 
         ' Users whose group lacks view rights for DataExtractExpTrans have the form closed.
         blnAllowView = clsData.gf_ValidateAllowViewForm("DataExtractExpTrans", CStr(clsData.UserGroupId), False)
-        If Not (blnAllowView) Then Me.Close()
+        If Not (blnAllowView) Then
+            Me.Close()
+            Return
+        End If
 
         Call validateOpeningYear()
     End Sub
