@@ -330,8 +330,11 @@ Public Class Trx_DataExtractExport_Consol
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
         Catch ex As Exception
-            ' On failure the cursor is restored, the loading circle stopped and the error reported.
+            ' On failure the cursor and progress are reset, the loading circle stopped and the
+            ' error reported.
             Me.Cursor = Cursors.Default
+            ProgressBar.Value = 0
+            lblPercentage.Text = "0%"
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
             'Response to the error
