@@ -48,10 +48,11 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
 
             '---- Check the user access rights to view the form
             Dim bView As Boolean = clsData.gf_ValidateAllowViewForm("AdvInterCoTrans", UserGroupId, False)
-            ' Me.Close does not end this handler, so the opening-year check below still runs after
-            ' a failed access check.
+            ' Return ends this handler after Close, so the opening-year check below runs only when
+            ' the access check passes.
             If bView = False Then
                 Me.Close()
+                Return
             End If
 
             validateOpeningYear()

@@ -105,6 +105,7 @@ Public Class Trx_DataExtractExport_Consol
         clsRptFormSetting.FormLoad_PreviousFormSetting(Me, Me.Name, False)
         If clsData.gf_ValidateAllowViewForm("DataExtractExpTrans", clsData.UserGroupId, False) = False Then
             Me.Close()
+            Return
         End If
         validateOpeningYear()
     End Sub

@@ -71,10 +71,11 @@ Public Class Trx_DataExtractExport_Consol_Other
         Dim blnAllowUser As Boolean = False
         blnAllowUser = gf_ValidateAllowViewForm("DataExtractExpTrans", clsData.UserGroupId, False)
 
-        ' Close does not end this method, so validateOpeningYear still runs after a denied user's
-        ' close request.
+        ' Return ends this method after Close, so validateOpeningYear runs only for an allowed
+        ' user.
         If Not blnAllowUser Then
             Me.Close()
+            Return
         End If
 
         validateOpeningYear()
