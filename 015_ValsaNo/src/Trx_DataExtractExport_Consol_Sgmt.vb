@@ -314,6 +314,8 @@ Public Class Trx_DataExtractExport_Consol_Sgmt
             SplashFrom.LoadingCircle1.Active = False
         Catch ex As Exception
             Cursor = Cursors.Default
+            ProgressBar.Value = 0
+            lblPercentage.Text = "0%"
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try
