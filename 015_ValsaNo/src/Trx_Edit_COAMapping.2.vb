@@ -57,7 +57,8 @@ Partial Public Class Trx_Edit_COAMapping
                 End If
             End With
         Catch ex As Exception
-
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -194,6 +195,7 @@ Partial Public Class Trx_Edit_COAMapping
     End Sub
 
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
 
         Try
             ' On the first row this does nothing, so Up never goes below index 0.
@@ -205,8 +207,13 @@ Partial Public Class Trx_Edit_COAMapping
                 ' Keeps the checkbox handlers from rebuilding grids while the controls are filled
                 ' from the record.
                 bIsLoadForm = True
-                Call RetrieveFormData()
+                Dim blnLoaded As Boolean = RetrieveFormData()
                 bIsLoadForm = False
+                If Not blnLoaded Then
+                    ' The load failed and was reported, so the record shown keeps its code.
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
 
                 ' Set to 1 whenever a record is loaded by navigation, and back to 0 whenever the
                 ' form is cleared.
@@ -224,6 +231,7 @@ Partial Public Class Trx_Edit_COAMapping
 
 
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
 
         Try
             ' On the last row this does nothing, so Down never passes the final index.
@@ -231,8 +239,12 @@ Partial Public Class Trx_Edit_COAMapping
                 sFinCode = CStr(dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_EditCOAMapping_Code").Value)
 
                 bIsLoadForm = True
-                Call RetrieveFormData()
+                Dim blnLoaded As Boolean = RetrieveFormData()
                 bIsLoadForm = False
+                If Not blnLoaded Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
 
                 iDeleteDirty = 1
                 mblnDirty = clsData.Modified.DIRTY_NO
@@ -323,10 +335,10 @@ Partial Public Class Trx_Edit_COAMapping
     End Sub
 
 
-    Private Sub RetrieveFormData()
+    Private Function RetrieveFormData() As Boolean
         Try
             With pclsTrxEditCOAMapping
-                .gf_RetrieveRecord(sFinCode, txtCode, txtDescription, _
+                Return .gf_RetrieveRecord(sFinCode, txtCode, txtDescription, _
                             cboEntity, lblPeriod, cboPeriod, txtEffectiveYear, cboEffectivePeriod, _
                             lblEffectivePeriod, cboTBType, cboMappingSort, chkMapHideMap, _
                             chkL2NetVar, chkL2VarZero, chkL3NetVar, chkL3VarZero, chkL4NetVar, chkL4VarZero, _
@@ -339,9 +351,10 @@ Partial Public Class Trx_Edit_COAMapping
             End With
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
+            Return False
         End Try
 
-    End Sub
+    End Function
 
     Private Sub chkMapHideMap_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkMapHideMap.CheckedChanged
 
