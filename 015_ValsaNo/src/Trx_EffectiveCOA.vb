@@ -61,7 +61,8 @@ Public Class Trx_EffectiveCOA
             ' Load.
             If blnIsAllowAccess = False Then Me.Close()
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            Me.Close()
         End Try
     End Sub
     ''' <summary>
@@ -298,13 +299,19 @@ Public Class Trx_EffectiveCOA
     End Sub
 
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
         Try
             ' Up stops at the first summary row; iCurRow moves only after the record loads.
             If iCurRow > 0 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_EffectiveCOA_Code").Value
                 bIsLoadForm = True
-                RetrieveFormData()
+                Dim blnLoaded As Boolean = RetrieveFormData()
                 bIsLoadForm = False
+                If Not blnLoaded Then
+                    ' The load failed and was reported, so the record shown keeps its code.
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
 
                 iDeleteDirty = 1
                 mblnDirty = 0
@@ -316,13 +323,18 @@ Public Class Trx_EffectiveCOA
     End Sub
 
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
         Try
             ' Down stops at the last summary row, mirroring NavigateUp.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_EffectiveCOA_Code").Value
                 bIsLoadForm = True
-                RetrieveFormData()
+                Dim blnLoaded As Boolean = RetrieveFormData()
                 bIsLoadForm = False
+                If Not blnLoaded Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
 
                 iDeleteDirty = 1
                 mblnDirty = 0
@@ -378,9 +390,9 @@ Public Class Trx_EffectiveCOA
 
     End Sub
 
-    Private Sub RetrieveFormData()
+    Private Function RetrieveFormData() As Boolean
         Try
-            pclsTrxEffectiveCOA.gf_RetrieveRecord(sFinCode, cboEntity, lblEffectivePeriod, cboEffectivePeriod, txtEffectiveYear, dgvMapping)
+            RetrieveFormData = pclsTrxEffectiveCOA.gf_RetrieveRecord(sFinCode, cboEntity, lblEffectivePeriod, cboEffectivePeriod, txtEffectiveYear, dgvMapping)
             ' Cleared so an export proposes a name built from this record rather than the previous
             ' one.
             sExportFileName = ""
@@ -400,6 +412,7 @@ Public Class Trx_EffectiveCOA
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
+            RetrieveFormData = False
         End Try
-    End Sub
+    End Function
 End Class
