@@ -293,6 +293,7 @@ Public Class Trx_HistoricalValue_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
@@ -316,7 +317,7 @@ Public Class Trx_HistoricalValue_Batch
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
