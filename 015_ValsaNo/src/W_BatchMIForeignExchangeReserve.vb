@@ -235,6 +235,7 @@ Public Class W_BatchMIForeignExchangeReserve
                             Me.BringToFront()
 
                             'Handle for No Data to Process
+                            Total_ProcessAmt = 0 : Total_AMtToProcess = 0
                             Call TotalBalance(Total_ProcessAmt, Total_AMtToProcess)
                             ' Both totals zero means the computation produced nothing to post. The
                             ' row is flagged instead of saved.
@@ -316,6 +317,7 @@ Public Class W_BatchMIForeignExchangeReserve
 
 
                                         Me.BringToFront()
+                                        myForm.Dispose()
 
                                     End If
                                 End If
@@ -389,7 +391,7 @@ Public Class W_BatchMIForeignExchangeReserve
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -415,7 +417,7 @@ Public Class W_BatchMIForeignExchangeReserve
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -443,7 +445,7 @@ Public Class W_BatchMIForeignExchangeReserve
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
