@@ -227,8 +227,9 @@ Public Class W_BatchMinorityInterestShareofProfit
                                 Me.BringToFront()
                                 ' Only the case where both totals are zero is tested, so the order
                                 ' in which the two totals are passed does not change that check.
-                                ' The totals are declared once for the whole handler and are not
-                                ' cleared between rows.
+                                ' The totals are declared once for the whole handler, so they are
+                                ' cleared before each row.
+                                dblTransacCredit = 0 : dblTransacDebit = 0
                                 Call Me.TotalBalance(dblTransacCredit, dblTransacDebit)
                                 ' When there are no debits or credits, nothing is saved or posted,
                                 ' and the row is marked yellow.
@@ -377,6 +378,7 @@ Public Class W_BatchMinorityInterestShareofProfit
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -397,6 +399,7 @@ Public Class W_BatchMinorityInterestShareofProfit
 
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -419,6 +422,7 @@ Public Class W_BatchMinorityInterestShareofProfit
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
