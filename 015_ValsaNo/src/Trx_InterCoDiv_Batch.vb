@@ -294,6 +294,7 @@ Public Class Trx_InterCoDiv_Batch
                                                                 Me.BringToFront()
                                                                 'Start Updating
                                                                 strError = CStr(CallByName(FormPrev, "gf_LoadWizardResultBatch", CallType.Method))
+                                                                FormPrev.Dispose()
 
                                                                 ' An empty string means the batch posted without
                                                                 ' error.

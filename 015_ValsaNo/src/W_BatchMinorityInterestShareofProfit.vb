@@ -293,6 +293,7 @@ Public Class W_BatchMinorityInterestShareofProfit
                                             ' It replaces the status, and the row's progress drops
                                             ' back to 0.
                                             Dim strErrorResult As String = CallByName(objInstance, "gf_LoadWizardResultBatch", CallType.Method)
+                                            objInstance.Dispose()
                                             If strErrorResult <> "" Then
                                                 .Rows(i).Cells("Progress").Value = 0
                                                 .Rows(i).Cells("Status").Value = strErrorResult

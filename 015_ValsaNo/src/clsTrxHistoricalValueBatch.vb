@@ -1134,6 +1134,7 @@ Public Class clsTrxHistoricalValueBatch
                     ' The text returned by gf_LoadWizardResultBatch becomes the row's error
                     ' status. An empty string means the form reported no error.
                     strBatchErrorStatus = CallByName(formToload, "gf_LoadWizardResultBatch", CallType.Method)
+                    formToload.Dispose()
                 End If
 
 

@@ -1243,6 +1243,7 @@ Public Class clsTrxRJEBatch
                         ' gf_ProcessData. A non-empty value marks the row as not completed.
                         strBatchErrorStatus = CallByName(myForm, "gf_LoadWizardResultBatch", CallType.Method)
                     End With
+                    myForm.Dispose()
                 End If 'If Not (myFormType Is Nothing) Then
             End If
         Catch ex As Exception

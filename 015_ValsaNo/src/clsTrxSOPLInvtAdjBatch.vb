@@ -1349,6 +1349,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
                                    chkIsGroup.Checked, _
                                    False, strRemark, strJournalCode, strFinJournalCode)
                         strBatchErrorStatus = CallByName(frmMatchingEntity, "gf_LoadWizardResultBatch", CallType.Method)
+                        frmMatchingEntity.Dispose()
                     End If
                 Else
                     Exit Function
