@@ -35,4 +35,25 @@ Public Class EditCOAMappingTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Up to a mapping that cannot be loaded keeps the code and row of the mapping shown, so a
+    ''' later save or delete does not reach the other one.
+    ''' </summary>
+    <Fact>
+    Public Sub UpKeepsTheShownMappingWhenThePreviousOneFailsToLoad()
+        Using New MessageBoxCloser
+            Using frm As New ValsaNo.Trx_Edit_COAMapping
+                Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic
+                frm.dgvSummary.dgvData.Columns.Add("Fin_EditCOAMapping_Code", "Code")
+                frm.dgvSummary.dgvData.Rows.Add("1")
+                frm.dgvSummary.dgvData.Rows.Add("2")
+                frm.GetType().GetField("iCurRow", flags).SetValue(frm, 1)
+                frm.GetType().GetField("sFinCode", flags).SetValue(frm, "2")
+                frm.GetType().GetMethod("NavigateUp", flags).Invoke(frm, Nothing)
+                Assert.Equal("2", frm.GetType().GetField("sFinCode", flags).GetValue(frm))
+                Assert.Equal(1, frm.GetType().GetField("iCurRow", flags).GetValue(frm))
+            End Using
+        End Using
+    End Sub
+
 End Class
