@@ -268,13 +268,14 @@ Public Class Trx_Compare_COA_Batch
                     If .gf_Validate(objError, dgvDetails, cboBatch, rdnImport, cboVersion, txtImportLocation, "Save") = True Then
                         If .gf_SaveRecord(dgvDetails, cboBatch.Text, txtImportLocation, Me.Name, cboVersion) = True Then
                             ' The form closes only after validation and save both succeed. An
-                            ' exception is caught and leaves the form open without a message.
+                            ' exception is caught, shown, and leaves the form open.
                             Call Me.Close()
                         End If
                     End If
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 
@@ -297,7 +298,7 @@ Public Class Trx_Compare_COA_Batch
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
@@ -405,7 +406,7 @@ Public Class Trx_Compare_COA_Batch
 
                         If lngMessage = MsgBoxResult.Yes Then
 
-                            If pclsTrxCompareBatchCommon.gf_ValidateUserSecurities(True, "BacthImExIntercoTrnx") = True Then
+                            If pclsTrxCompareBatchCommon.gf_ValidateUserSecurities(True, "CompareModuleTranx") = True Then
 
                                 If .gf_Validate(objError, dgvDetails, cboBatch, rdnImport, cboVersion, txtImportLocation, "Save") = True Then
                                     ' Saved under sBatchName, the batch being left, not under the
