@@ -273,6 +273,7 @@ Public Class Trx_Compare_TB_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
@@ -300,6 +301,7 @@ Public Class Trx_Compare_TB_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
