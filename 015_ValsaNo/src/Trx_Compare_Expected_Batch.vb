@@ -304,6 +304,7 @@ Public Class Trx_Compare_Expected_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
@@ -333,6 +334,7 @@ Public Class Trx_Compare_Expected_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
            
         Finally
             'nothing happened
