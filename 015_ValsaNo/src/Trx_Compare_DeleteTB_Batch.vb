@@ -144,6 +144,7 @@ Public Class Trx_Compare_DeleteTB_Batch
         Dim strPeriod As String
         Dim strFiscalYear As String
         Dim objThread As Thread = Nothing
+        Dim blnTransOpen As Boolean = False
         ' The form is disabled while the deletion runs on this thread, which stops edits to the
         ' grid during the loop. The background thread only drives the progress display.
         Me.Enabled = False
@@ -179,6 +180,7 @@ Public Class Trx_Compare_DeleteTB_Batch
                                     ' Each ticked row gets its own transaction, so rows already
                                     ' committed stay deleted if a later row fails.
                                     clsConnection.gf_BeginTrans()
+                                    blnTransOpen = True
                                     strEntity = clsExtended.IsDBStrNull(.Rows(a).Cells("Entity").Value)
                                     strEntityCode = clsExtended.IsDBStrNull(.Rows(a).Cells("EntityCode").Value)
                                     strCompareVersionCode = clsExtended.IsDBStrNull(.Rows(a).Cells("Fin_CompareVer_Code").Value)
@@ -212,7 +214,9 @@ Public Class Trx_Compare_DeleteTB_Batch
                                         , "" _
                                         )
                                         If Not blnValidation Then
-                                            Exit Sub
+                                            clsConnection.gf_RollbackTrans()
+                                            blnTransOpen = False
+                                            Continue For
                                         End If
 
                                         ' The grid row is removed only after the delete and the
@@ -220,8 +224,10 @@ Public Class Trx_Compare_DeleteTB_Batch
                                         ' visible and ticked.
                                         .Rows.RemoveAt(a)
                                         clsConnection.gf_CommitTrans()
+                                        blnTransOpen = False
                                     Else
                                         clsConnection.gf_RollbackTrans()
+                                        blnTransOpen = False
                                     End If
                                 End If
                             Next
@@ -237,6 +243,7 @@ Public Class Trx_Compare_DeleteTB_Batch
 
 
         Catch ex As Exception
+            If blnTransOpen Then clsConnection.gf_RollbackTrans()
             If (Thread.CurrentThread.ThreadState And Threading.ThreadState.AbortRequested) <> 0 Then
                 Thread.ResetAbort()
             End If
@@ -247,8 +254,8 @@ Public Class Trx_Compare_DeleteTB_Batch
             Me.Refresh()
             gclsError.gf_ErrorHandler(ex)
         Finally
-            ' Finally also runs on the Exit Sub inside the loop, so the cursor and the enabled
-            ' form are always restored.
+            ' Finally also runs on every exit, so the cursor and the enabled form are always
+            ' restored.
             Me.Cursor = Cursors.Default
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
