@@ -142,6 +142,7 @@ Public Class Trx_Compare_DeleteExpected_Batch
             Dim pFin_Period_Code As String
             Dim pFiscalPeriod As String
             Dim pFiscalYear As String
+            Dim pTransOpen As Boolean = False
             Try
                 If pclsTrxCompareDeleteBatch.gf_ValidateUserSecurities(False) Then
                     If pclsTrxCompareDeleteBatch.gf_Validate(ErrorProvider, chkShowAll, dgvDetails) Then
@@ -156,6 +157,7 @@ Public Class Trx_Compare_DeleteExpected_Batch
                                     If .Rows(pDGVCurrentRow).Cells("Select").Value Then
                                         'Begin New Trans
                                         gf_BeginTrans()
+                                        pTransOpen = True
                                         pTrx_Compare_Expected_Result_Detail_Code = IsDBStrNull(.Rows(pDGVCurrentRow).Cells("EntityCode").Value)
                                         pEntity = IsDBStrNull(.Rows(pDGVCurrentRow).Cells("Entity").Value)
                                         pFin_CompareVer_Code = IsDBStrNull(.Rows(pDGVCurrentRow).Cells("Fin_CompareVer_Code").Value)
@@ -172,11 +174,12 @@ Public Class Trx_Compare_DeleteExpected_Batch
                                         If pclsTrxCompareExpectedBatch.gf_DeleteRecord(pTrx_Compare_Expected_Result_Detail_Code, pFin_CompareVer_Code, pFin_Period_Code) Then
 
                                             ' The audit entry is written inside the same
-                                            ' transaction as the delete, before the commit. Exit
-                                            ' Sub still runs the outer Finally, so the form is
-                                            ' re-enabled either way.
+                                            ' transaction as the delete, before the commit. If it
+                                            ' fails, the row is rolled back like a failed delete.
                                             If gf_AuditTrialInsert(Me.Name, pVersion, "", "", "", "", "", "", pEntity, "", "", pFiscalYear, pFiscalPeriod, "", "Delete", True, "") = False Then
-                                                Exit Sub
+                                                gf_RollbackTrans()
+                                                pTransOpen = False
+                                                Continue For
                                             End If
                                             ' The row leaves the grid only after both the delete
                                             ' and the audit entry succeed. A failed delete is
@@ -184,9 +187,11 @@ Public Class Trx_Compare_DeleteExpected_Batch
                                             .Rows.RemoveAt(pDGVCurrentRow)
                                             'Commit Trans
                                             gf_CommitTrans()
+                                            pTransOpen = False
                                         Else
                                             'RollBack Trans
                                             gf_RollbackTrans()
+                                            pTransOpen = False
                                         End If
                                     End If
                                 Next
@@ -201,6 +206,7 @@ Public Class Trx_Compare_DeleteExpected_Batch
 
 
             Catch ex As System.Exception
+                If pTransOpen Then gf_RollbackTrans()
                 System.Threading.Thread.Sleep(1000)
                 SplashFrom.LoadingCircle1.Active = False
                 Me.Enabled = True
