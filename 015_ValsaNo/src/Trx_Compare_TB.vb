@@ -52,6 +52,7 @@ Public Class Trx_Compare_TB
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         If clsData.gf_CloseForm(mblnDirty) = DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
+            Exit Sub
         End If
 
         mblnDirty = clsData.Modified.NO
