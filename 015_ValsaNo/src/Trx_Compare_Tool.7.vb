@@ -190,11 +190,12 @@ Partial Public Class Trx_Compare_Tool
             mblnDirty = clsData.Modified.No
             iDeleteDirty = clsData.Modified.No
         Else
-            ' On the detail tab the comparison always opens on TabCompareTB and the dirty flag
-            ' is cleared.
+            ' On the detail tab the comparison always opens on TabCompareTB. The dirty flag is
+            ' cleared only if it was clear before, so pending edits keep their save prompt.
+            Dim blnWasClean As Boolean = (mblnDirty = clsData.Modified.No)
             txtCode.Focus()
             tabComparing.SelectTab("TabCompareTB")
-            mblnDirty = clsData.Modified.No
+            If blnWasClean Then mblnDirty = clsData.Modified.No
         End If
     End Sub
 End Class
