@@ -390,6 +390,7 @@ Partial Public Class Trx_Compare_Tool
                         .Close()
                     End With
                 Catch ex As Exception
+                    gclsError.gf_ErrorHandler(ex)
                 End Try
             End If
 
