@@ -21,4 +21,22 @@ Public Class CompareToolTests
         Assert.Equal("Code cannot contain space.", objError.GetError(txtCode))
     End Sub
 
+    ''' <summary>
+    ''' A click on the tab strip while the details are open keeps pending edits marked changed, so the
+    ''' next close still offers to save them.
+    ''' </summary>
+    <Fact>
+    Public Sub TabStripClickOnDetailsKeepsEditsModified()
+        Const flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Using frm As New ValsaNo.Trx_Compare_Tool
+            Dim tabInfomation As TabControl = frm.Controls.Find("tabInfomation", True)(0)
+            tabInfomation.SelectedIndex = 1
+            GetType(ValsaNo.Trx_Compare_Tool).GetField("mblnDirty", flags).SetValue(frm, FMergeBusiness.clsData.Modified.Dirty)
+
+            GetType(ValsaNo.Trx_Compare_Tool).GetMethod("TabInfomation_Click", flags).Invoke(frm, New Object() {tabInfomation, EventArgs.Empty})
+
+            Assert.Equal(FMergeBusiness.clsData.Modified.Dirty, CType(GetType(ValsaNo.Trx_Compare_Tool).GetField("mblnDirty", flags).GetValue(frm), FMergeBusiness.clsData.Modified))
+        End Using
+    End Sub
+
 End Class
