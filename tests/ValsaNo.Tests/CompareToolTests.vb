@@ -39,4 +39,22 @@ Public Class CompareToolTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A Yes to the save prompt when closing the journal popup, with a save that is refused, keeps
+    ''' the popup's edits marked changed instead of dropping them.
+    ''' </summary>
+    <Fact>
+    Public Sub JournalCloseWithRefusedSaveKeepsEditsModified()
+        Const flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Using New MessageBoxCloser(DialogResult.Yes)
+            Using frm As New ValsaNo.Trx_Compare_Jr(New DataTable, 2, "1")
+                GetType(ValsaNo.Trx_Compare_Jr).GetField("mblnDirty", flags).SetValue(frm, FMergeBusiness.clsData.Modified.Dirty)
+
+                GetType(ValsaNo.Trx_Compare_Jr).GetMethod("tlbBsForm_ToolBarbtnClose_Click", flags).Invoke(frm, Nothing)
+
+                Assert.Equal(FMergeBusiness.clsData.Modified.Dirty, CType(GetType(ValsaNo.Trx_Compare_Jr).GetField("mblnDirty", flags).GetValue(frm), FMergeBusiness.clsData.Modified))
+            End Using
+        End Using
+    End Sub
+
 End Class
