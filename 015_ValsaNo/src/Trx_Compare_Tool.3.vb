@@ -76,7 +76,7 @@ Partial Public Class Trx_Compare_Tool
                                 objfrmJrNote.Close()
                                 objfrmJrNote = Nothing
                             Catch ex As Exception
-
+                                gclsError.gf_ErrorHandler(ex)
                             End Try
                         End If
 

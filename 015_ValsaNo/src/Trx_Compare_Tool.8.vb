@@ -308,6 +308,7 @@ Partial Public Class Trx_Compare_Tool
                 .Close()
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -333,6 +334,7 @@ Partial Public Class Trx_Compare_Tool
                 .Close()
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
