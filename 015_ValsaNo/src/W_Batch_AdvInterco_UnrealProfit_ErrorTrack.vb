@@ -144,7 +144,7 @@ Public Class W_Batch_AdvInterco_UnrealProfit_ErrorTrack
                 If e.ColumnIndex = .Columns("EntityI").Index Or e.ColumnIndex = .Columns("EntityII").Index Then
                     ' Only a non-empty entity value marks the batch changed. Clearing the entity
                     ' cells at 391 and 401 does not re-arm bCellIsChange.
-                    If IsDBStrNull(.SelectedCells(0).Value) <> "" Then
+                    If IsDBStrNull(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) <> "" Then
                         mblnDirty = clsData.Modified.Changed
                         bCellIsChange = True
                     End If
@@ -784,8 +784,7 @@ Public Class W_Batch_AdvInterco_UnrealProfit_ErrorTrack
             If System.IO.Directory.Exists(strPath) Then form.SelectedPath = strPath
         End If
 
-        form.ShowDialog(Me)
-        If form.SelectedPath > "" Then
+        If form.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso form.SelectedPath > "" Then
             txtImportLocation.Text = form.SelectedPath & "\Export"
         End If
     End Sub
