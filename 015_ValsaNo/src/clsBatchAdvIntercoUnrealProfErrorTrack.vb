@@ -318,6 +318,7 @@ Public Class clsBatchAdvIntercoUnrealProfErrorTrack
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             Return False
         End Try
 
@@ -933,6 +934,7 @@ Public Class clsBatchAdvIntercoUnrealProfErrorTrack
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             gf_ValidateCopy = False
         End Try
 
