@@ -725,11 +725,7 @@ Public Class W_Batch_AdvIntercoAsso_UnrealProfit_ErrT
                 form.SelectedPath = strFolderName
             End If
         End If
-        form.ShowDialog(Me)
-
-        ' The ShowDialog result is not read. On Cancel, SelectedPath keeps its earlier value, so
-        ' the box is rewritten with that folder plus "\Export".
-        If form.SelectedPath > "" Then
+        If form.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso form.SelectedPath > "" Then
             ' The stored location is always the chosen folder plus "\Export". The trimming above
             ' depends on this exact suffix, so change both together.
             txtImportLocation.Text = form.SelectedPath & "\Export"

@@ -682,9 +682,7 @@ Public Class W_Batch_RptAdvInterco_Details
             End If
         End If
 
-        form.ShowDialog(Me)
-
-        If form.SelectedPath > "" Then
+        If form.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso form.SelectedPath > "" Then
             Me.txtImportLocation.Text = form.SelectedPath & "\" & "Export"
 
         End If
