@@ -143,7 +143,7 @@ Public Class W_Batch_AdvIntercoAsso_UnrealProfit_ErrT
                 End If
                 If e.ColumnIndex = .Columns("EntityI").Index Or e.ColumnIndex = .Columns("EntityII").Index Then
                     ' Clearing an entity cell to empty does not mark the form dirty.
-                    If clsExtended.IsDBStrNull(.SelectedCells(0).Value) <> "" Then
+                    If clsExtended.IsDBStrNull(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) <> "" Then
                         mblnDirty = clsData.Modified.Yes
                         bCellIsChange = True
                     End If
