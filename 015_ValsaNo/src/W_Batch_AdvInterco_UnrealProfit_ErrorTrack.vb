@@ -510,6 +510,8 @@ Public Class W_Batch_AdvInterco_UnrealProfit_ErrorTrack
             Me.Enabled = True
             Me.BringToFront()
             Me.Refresh()
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             dgvDetails.SetBack_UserChoose_first_VerticalScrollRowIndex_Display()
             Me.Cursor = Cursors.Default
