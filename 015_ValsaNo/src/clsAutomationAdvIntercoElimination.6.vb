@@ -387,6 +387,7 @@ Partial Public Class clsAutomationAdvIntercoElimination
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             gf_ValidatedInventory = False
         End Try
     End Function

@@ -451,6 +451,7 @@ Partial Public Class clsAutomationIntercoElimination
                 End With
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             gf_ValidatedSegmentAllocationAdjVarCode = False
             Exit Function
         End Try
