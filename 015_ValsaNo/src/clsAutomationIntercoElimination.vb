@@ -146,10 +146,10 @@ Partial Public Class clsAutomationIntercoElimination
             Dim intMaxCol As Integer = 0
 
             ' intMaxCol is reused here to hold a string position. The path gets ".xls" appended
-            ' only when ".xls" appears nowhere in it. The test is case-sensitive and matches
-            ' anywhere, so "Setup" becomes "Setup.xls" while "Setup.xlsx" is left as it is.
-            ' Because strLocation is ByRef, the caller also sees the changed path.
-            intMaxCol = strLocation.IndexOf(".xls")
+            ' only when ".xls" appears nowhere in it. The test ignores case and matches
+            ' anywhere, so "Setup" becomes "Setup.xls" while "Setup.xlsx" and "SETUP.XLS" are left
+            ' as they are. Because strLocation is ByRef, the caller also sees the changed path.
+            intMaxCol = strLocation.ToLower.IndexOf(".xls")
 
             If intMaxCol = -1 Then
                 strLocation = strLocation & ".xls"
