@@ -122,13 +122,13 @@ Partial Public Class Trx_SOCIEEntry
                         ClearForm()
                         bIsLoadForm = False
                         cboPeriod.Focus()
+                        mblnDirty = clsData.Modified.No
                     End If
 
                     Me.Cursor = Cursors.Default
                     Application.DoEvents()
                     SplashFrom.LoadingCircle1.Active = False
                     Application.DoEvents()
-                    mblnDirty = clsData.Modified.No
                 End If
 
             End If
