@@ -471,11 +471,13 @@ Public Class Trx_SOCIEEntry_Template
                 If e.ColumnIndex = 2 Then
                     .Rows(e.RowIndex).Cells("Amount").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Rows(e.RowIndex).Cells("Amount").Value))
                 End If
-                If e.ColumnIndex = 3 Then
+                If e.ColumnIndex = 2 Or e.ColumnIndex = 3 Then
                     ' BFAmount mirrors Amount with the opposite sign while IncludeBF is ticked.
                     ' For example, an Amount of 1,500 gives a BFAmount of -1,500.
                     If .Rows(e.RowIndex).Cells("IncludeBF").Value = True Then
                         .Rows(e.RowIndex).Cells("BFAmount").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Rows(e.RowIndex).Cells("Amount").Value) * -1)
+                    Else
+                        .Rows(e.RowIndex).Cells("BFAmount").Value = "0"
                     End If
                 End If
                 ' The PY Adj tab keeps two totals, one for Amount and one for BFAmount, and both
