@@ -54,7 +54,7 @@ Partial Public Class Trx_SOCIEEntry
                 If e.ColumnIndex = 2 Then 'Amount
                     .Rows(e.RowIndex).Cells("Amount").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Rows(e.RowIndex).Cells("Amount").Value), False)
                 End If
-                If e.ColumnIndex = 3 Then 'IncludeBF
+                If e.ColumnIndex = 2 Or e.ColumnIndex = 3 Then 'Amount or IncludeBF
                     If .Rows(e.RowIndex).Cells("IncludeBF").Value = True Then
                         ' The brought-forward amount is the negated Amount, e.g. Amount 1,500.00
                         ' gives BFAmount -1,500.00. Clearing IncludeBF sets it back to 0.
