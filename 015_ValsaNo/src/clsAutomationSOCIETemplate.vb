@@ -150,8 +150,8 @@ Partial Public Class clsAutomationSOCIETemplate
 
         Try
 
-            ' Starts as True. Only the cancelled overwrite, a failed audit insert or an exception
-            ' turn it to False.
+            ' Starts as True. Only the cancelled overwrite, a failed sheet rename, a failed audit
+            ' insert or an exception turn it to False.
             gf_ExportSOCIETemplate = True
 
             Dim sLocation As String = txtDefaultLoc.Text.Trim
@@ -222,7 +222,7 @@ Partial Public Class clsAutomationSOCIETemplate
             pclsTrxAdvIntercoStockImportBatch.gf_ExecuteExcel(True, rptView, lDSExport, strTitle, DataSetName, RptName, sFileName, strCurrency, strCriteria, sLocation)
 
             'Replace the Worksheet name
-            gf_ChangeWorksheetName(sLocation, sFileName)
+            If gf_ChangeWorksheetName(sLocation, sFileName) = False Then Return False
 
             'Return True, into Audit Trial
             If FMergeBusiness.clsExtended.gf_AuditTrialInsert(sFormName, sLocation, sFileName, "", "", "", "", cboGroup.Text.Trim, cboEntity.Text.Trim, "", "", "", "", "", "Export", False, "") = False Then
