@@ -587,6 +587,7 @@ Partial Public Class clsAutomationSOCIETemplate
         Catch ex As Exception
             ' An exception stops the scan. Errors logged before it stay in tblErrorLog, so the log
             ' may be partial when this returns False.
+            gclsError.gf_ErrorHandler(ex, False)
             pf_ImportSOCIETempExcelValidation = False
         End Try
     End Function

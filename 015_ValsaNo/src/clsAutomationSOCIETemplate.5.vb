@@ -139,7 +139,8 @@ Partial Public Class clsAutomationSOCIETemplate
         Catch ex As Exception
             ' Any exception ends validation with False, including a missing expected column, which
             ' makes the DataRow indexer throw. Errors already written to tblErrorLog stay there,
-            ' and nothing is logged for the exception itself.
+            ' and the exception itself is traced.
+            gclsError.gf_ErrorHandler(ex, False)
             pf_ImportOCIExcelValidation = False
 
         End Try
@@ -249,7 +250,8 @@ Partial Public Class clsAutomationSOCIETemplate
             End With
 
         Catch ex As Exception
-            ' As in the OCI check, an exception returns False without being logged.
+            ' As in the OCI check, an exception is traced and returns False.
+            gclsError.gf_ErrorHandler(ex, False)
             pf_ImportSOCIEExcelValidation = False
 
         End Try
@@ -371,7 +373,8 @@ Partial Public Class clsAutomationSOCIETemplate
             End With
 
         Catch ex As Exception
-            ' As in the other checks, an exception returns False without being logged.
+            ' As in the other checks, an exception is traced and returns False.
+            gclsError.gf_ErrorHandler(ex, False)
             pf_ImportPYAdjExcelValidation = False
 
         End Try
