@@ -166,6 +166,8 @@ Partial Public Class clsAutomationSOCIETemplate
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedOCIMainTranx = False
         End Try
     End Function
@@ -288,6 +290,8 @@ Partial Public Class clsAutomationSOCIETemplate
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedOCISubTranx = False
         End Try
     End Function
@@ -598,6 +602,8 @@ Partial Public Class clsAutomationSOCIETemplate
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedSOCIESubTranx = False
         End Try
     End Function

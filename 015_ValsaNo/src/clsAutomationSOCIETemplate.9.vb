@@ -90,8 +90,8 @@ Partial Public Class clsAutomationSOCIETemplate
             End With
 
         Catch ex As Exception
-            ' An exception leaves sReturnMsg and iErrorType as they were, so the caller gets False
-            ' with no message.
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedTransfer = False
         End Try
 
