@@ -741,10 +741,9 @@ Public Class W_Batch_Forex_Movement
             End If
         End If
 
-        form.ShowDialog(Me)
-        ' Cancel does not clear SelectedPath. The field is therefore rewritten from the last path,
-        ' and obj_TextChanged marks the form dirty.
-        If form.SelectedPath > "" Then
+        ' Cancel does not clear SelectedPath, so the field is rewritten only when the user
+        ' confirms, and obj_TextChanged then marks the form dirty.
+        If form.ShowDialog(Me) = DialogResult.OK AndAlso form.SelectedPath > "" Then
             txtImportLocation.Text = form.SelectedPath
             txtImportLocation.Text += "\Export"
         End If
