@@ -119,10 +119,8 @@ Public Class M_Automation_NTFSTemplateSetup
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         If rbtnExport.Checked = True Then
-            form.ShowDialog(Me)
-            ' Cancel is not checked, so a path picked earlier is reapplied, e.g. "C:\Reports"
-            ' gives "C:\Reports\Export".
-            If form.SelectedPath > "" Then txtDefaultLoc.Text = form.SelectedPath & "\Export"
+            ' Only a confirmed choice is applied, e.g. "C:\Reports" gives "C:\Reports\Export".
+            If form.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso form.SelectedPath > "" Then txtDefaultLoc.Text = form.SelectedPath & "\Export"
         Else
             With OpenFileDialog
                 .InitialDirectory = Application.StartupPath & "\Export"

@@ -498,8 +498,7 @@ Retrieve:
         If clsExtended.IsDBStrNull(txtImportLocation.Text) <> "" Then
             If IO.Directory.Exists(txtImportLocation.Text) Then form.SelectedPath = txtImportLocation.Text
         End If
-        form.ShowDialog(Me)
-        If form.SelectedPath > "" Then txtImportLocation.Text = form.SelectedPath
+        If form.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso form.SelectedPath > "" Then txtImportLocation.Text = form.SelectedPath
     End Sub
 
     ''' <summary>

@@ -454,8 +454,7 @@ Public Class Rpt_Compare_Rpt_Batch
             End If
         End If
 
-        FolderBrowserDialog.ShowDialog(Me)
-        If FolderBrowserDialog.SelectedPath > "" Then
+        If FolderBrowserDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
             txtImportLocation.Text = FolderBrowserDialog.SelectedPath
         End If
     End Sub

@@ -505,11 +505,8 @@ Public Class Rpt_Compare_VarRpt_Batch
             End If
         End If
 
-        FolderBrowserDialog.ShowDialog(Me)
-
-        ' The dialog result is not checked. After Cancel, SelectedPath still holds the preset
-        ' folder, so the text keeps its value.
-        If FolderBrowserDialog.SelectedPath > "" Then
+        ' Cancel does not clear SelectedPath, so the text is rewritten only when the user confirms.
+        If FolderBrowserDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
             txtImportLocation.Text = FolderBrowserDialog.SelectedPath
         End If
 

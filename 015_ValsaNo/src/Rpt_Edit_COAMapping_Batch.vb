@@ -200,11 +200,8 @@ Public Class Rpt_Edit_COAMapping_Batch
             End If
         End If
 
-        FolderBrowserDialog.ShowDialog(Me)
-
-        ' The dialog result isn't checked. On cancel SelectedPath still holds the path prefilled
-        ' above, so the text keeps its value.
-        If FolderBrowserDialog.SelectedPath > "" Then
+        ' Cancel does not clear SelectedPath, so the text is rewritten only when the user confirms.
+        If FolderBrowserDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
             txtImportLocation.Text = FolderBrowserDialog.SelectedPath
         End If
 

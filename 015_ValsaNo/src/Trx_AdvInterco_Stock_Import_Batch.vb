@@ -483,8 +483,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                 FolderBrowserDialog.SelectedPath = txtImportLocation.Text
             End If
         End If
-        FolderBrowserDialog.ShowDialog(Me)
-        If FolderBrowserDialog.SelectedPath > "" Then
+        If FolderBrowserDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
             txtImportLocation.Text = FolderBrowserDialog.SelectedPath
         End If
     End Sub

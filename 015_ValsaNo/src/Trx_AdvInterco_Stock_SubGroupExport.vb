@@ -147,10 +147,9 @@ Public Class Trx_AdvInterco_Stock_SubGroupExport
 #End Region
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
-        form.ShowDialog(Me)
-        ' Only a non-empty selection replaces the location. For example, choosing C:\Data gives
-        ' C:\Data\Export.
-        If form.SelectedPath > "" Then
+        ' Only a confirmed, non-empty selection replaces the location. For example, choosing
+        ' C:\Data gives C:\Data\Export.
+        If form.ShowDialog(Me) = DialogResult.OK AndAlso form.SelectedPath > "" Then
             txtDefaultLoc.Text = form.SelectedPath & "\Export"
         End If
     End Sub

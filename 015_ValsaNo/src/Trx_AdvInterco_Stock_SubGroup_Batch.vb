@@ -477,10 +477,8 @@ Public Class Trx_AdvInterco_Stock_SubGroup_Batch
         If clsExtended.IsDBStrNull(Me.txtImportLocation.Text) <> "" Then
             If System.IO.Directory.Exists(Me.txtImportLocation.Text) Then FolderBrowserDialog.SelectedPath = Me.txtImportLocation.Text
         End If
-        FolderBrowserDialog.ShowDialog(Me)
-        ' The dialog result is not checked. On Cancel, SelectedPath still holds the preset or
-        ' previous folder, and that folder is written back.
-        If FolderBrowserDialog.SelectedPath > "" Then Me.txtImportLocation.Text = FolderBrowserDialog.SelectedPath
+        ' Cancel does not clear SelectedPath, so the text is rewritten only when the user confirms.
+        If FolderBrowserDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then Me.txtImportLocation.Text = FolderBrowserDialog.SelectedPath
     End Sub
 
 

@@ -175,11 +175,8 @@ Public Class Trx_BatchImportTB_MultiPeriod
             End If
         End If
         ' Show the FolderBrowserDialog.
-        FolderBrowserDialog.ShowDialog(Me)
-
-        ' The dialog result is not checked; any non-empty SelectedPath, including the one preset
-        ' above, is written back.
-        If FolderBrowserDialog.SelectedPath > "" Then
+        ' Cancel does not clear SelectedPath, so the text is rewritten only when the user confirms.
+        If FolderBrowserDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
             txtImportLocation.Text = FolderBrowserDialog.SelectedPath
         End If
 

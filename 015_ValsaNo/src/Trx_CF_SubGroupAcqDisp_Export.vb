@@ -130,10 +130,9 @@ Public Class Trx_CF_SubGroupAcqDisp_Export
     End Sub
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
-        form.ShowDialog(Me)
-        ' The dialog result is not checked, so a cancel keeps whatever path was chosen before.
-        ' "\Export" is always appended, e.g. "C:\Data" becomes "C:\Data\Export".
-        If form.SelectedPath > "" Then
+        ' Only a confirmed selection replaces the location. "\Export" is always appended, e.g.
+        ' "C:\Data" becomes "C:\Data\Export".
+        If form.ShowDialog(Me) = DialogResult.OK AndAlso form.SelectedPath > "" Then
             Me.txtDefaultLoc.Text = form.SelectedPath + "\Export"
         End If
     End Sub

@@ -152,9 +152,7 @@ Public Class Trx_CashFlow_SubGroup_Forex_Export
 
     End Sub
     Private Sub btnBrowse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
-        form.ShowDialog(Me)
-
-        If form.SelectedPath > "" Then
+        If form.ShowDialog(Me) = DialogResult.OK AndAlso form.SelectedPath > "" Then
             'Change to selected Path
             txtDefaultLoc.Text = form.SelectedPath & "\Export"
         End If

@@ -478,11 +478,8 @@ Public Class Trx_TBRawData_Conveter
             End If
         End If
 
-        FolderBrowserDialog1.ShowDialog(Me)
-
-        ' The dialog result is not checked, so after Cancel any path still held in SelectedPath is
-        ' written back.
-        If FolderBrowserDialog1.SelectedPath > "" Then
+        ' Cancel does not clear SelectedPath, so the text is rewritten only when the user confirms.
+        If FolderBrowserDialog1.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath > "" Then
             Me.txtExportLocation.Text = FolderBrowserDialog1.SelectedPath
         End If
     End Sub

@@ -157,10 +157,9 @@ Public Class Trx_Automation_CFTranDesc
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
 
         If rbtnExport.Checked Then
-            form.ShowDialog(Me)
-            ' A cancelled dialog leaves SelectedPath as before, so the location only changes on a
-            ' non-empty path. For example, choosing C:\Data sets C:\Data\Export.
-            If form.SelectedPath > "" Then
+            ' A cancelled dialog leaves SelectedPath as before, so the location only changes when
+            ' the user confirms. For example, choosing C:\Data sets C:\Data\Export.
+            If form.ShowDialog(Me) = DialogResult.OK AndAlso form.SelectedPath > "" Then
                 txtDefaultLoc.Text = form.SelectedPath + "\Export"
             End If
         Else

@@ -101,9 +101,8 @@ Public Class Trx_Automation_COA
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         If rbtnExport.Checked Then
             ' The dialog object is reused, so SelectedPath keeps the last choice even after a
-            ' cancel.
-            form.ShowDialog(Me)
-            If form.SelectedPath > "" Then
+            ' cancel; only a confirmed choice changes the location.
+            If form.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso form.SelectedPath > "" Then
                 ' Exports go to an Export subfolder, e.g. C:\Data becomes C:\Data\Export.
                 Me.txtDefaultLoc.Text = form.SelectedPath & "\" & "Export"
             End If

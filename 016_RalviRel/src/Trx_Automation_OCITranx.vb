@@ -113,8 +113,7 @@ Public Class Trx_Automation_OCITranx
 
     Private Sub btnBrowse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         If rbtnExport.Checked = True Then
-            form.ShowDialog(Me)
-            If form.SelectedPath > "" Then
+            If form.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso form.SelectedPath > "" Then
                 ' "\Export" is appended to the chosen folder, e.g. C:\Data becomes C:\Data\Export.
                 txtDefaultLoc.Text = form.SelectedPath & "\Export"
             End If

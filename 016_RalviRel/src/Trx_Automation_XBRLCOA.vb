@@ -172,10 +172,9 @@ Public Class Trx_Automation_XBRLCOA
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         If rbtnExport.Checked = True Then
 
-            form.ShowDialog(Me)
-            ' Any non-empty SelectedPath is used with "\Export" appended, so C:\Data becomes
-            ' C:\Data\Export.
-            If form.SelectedPath > "" Then
+            ' A confirmed, non-empty SelectedPath is used with "\Export" appended, so C:\Data
+            ' becomes C:\Data\Export.
+            If form.ShowDialog(Me) = DialogResult.OK AndAlso form.SelectedPath > "" Then
                 txtDefaultLoc.Text = form.SelectedPath & "\Export"
             End If
 

@@ -124,10 +124,9 @@ Public Class Trx_Automation_XBRLCat
    
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         If rbtnExport.Checked = True Then
-            form.ShowDialog(Me)
-            ' A non-empty choice gets an Export subfolder appended, so C:\Data becomes
+            ' A confirmed, non-empty choice gets an Export subfolder appended, so C:\Data becomes
             ' C:\Data\Export.
-            If form.SelectedPath > "" Then
+            If form.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso form.SelectedPath > "" Then
                 txtDefaultLoc.Text = form.SelectedPath + "\Export"
             End If
         Else

@@ -187,9 +187,7 @@ Public Class Trx_Automation_XBRLItem
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         If Me.rbtnExport.Checked Then
-            form.ShowDialog(Me)
-
-            If form.SelectedPath > "" Then
+            If form.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso form.SelectedPath > "" Then
                 ' The chosen folder gets \Export appended, so C:\Data becomes C:\Data\Export.
                 Me.txtDefaultLoc.Text = form.SelectedPath & "\Export"
             End If

@@ -131,8 +131,7 @@ Public Class Trx_Automation_XBRLNotes
     End Sub
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         If rbtnExport.Checked Then
-            form.ShowDialog(Me)
-            If form.SelectedPath > "" Then
+            If form.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso form.SelectedPath > "" Then
                 ' \Export is appended to the chosen folder, so picking C:\Reports gives
                 ' C:\Reports\Export.
                 txtDefaultLoc.Text = form.SelectedPath & "\Export"

@@ -107,8 +107,7 @@ Public Class Trx_Automation_XBRLOCI
 #Region "Control"
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         If rbtnExport.Checked Then
-            form.ShowDialog(Me)
-            If form.SelectedPath > "" Then
+            If form.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso form.SelectedPath > "" Then
                 ' The subfolder is appended to the chosen path, e.g. C:\Reports becomes
                 ' C:\Reports\Export.
                 txtDefaultLoc.Text = form.SelectedPath & "\Export"

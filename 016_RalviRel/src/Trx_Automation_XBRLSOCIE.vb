@@ -113,11 +113,9 @@ Public Class Trx_Automation_XBRLSOCIE
 #Region " Button Control Box Event "
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         If rbtnExport.Checked = True Then
-            Me.form.ShowDialog(Me)
-
-            ' True for any non-empty path. The export location is always the Export subfolder of
-            ' the chosen folder.
-            If form.SelectedPath > "" Then
+            ' True for a confirmed, non-empty path. The export location is always the Export
+            ' subfolder of the chosen folder.
+            If Me.form.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso form.SelectedPath > "" Then
                 txtDefaultLoc.Text = form.SelectedPath + "\Export"
             End If
         Else

@@ -396,11 +396,8 @@ Public Class Trx_COAMapExtend_Batch
                 FolderBrowserDialog.SelectedPath = Me.txtImportLocation.Text
             End If
         End If
-        ' The dialog result is not checked; on cancel, SelectedPath keeps the preset folder, so
-        ' the text box is left as it was.
-        FolderBrowserDialog.ShowDialog(Me)
-
-        If FolderBrowserDialog.SelectedPath > "" Then
+        ' Cancel does not clear SelectedPath, so the text is rewritten only when the user confirms.
+        If FolderBrowserDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
             Me.txtImportLocation.Text = FolderBrowserDialog.SelectedPath
         End If
 

@@ -504,10 +504,8 @@ Public Class Trx_ConvertingRule_Batch
             If Directory.Exists(txtDefaultLocation.Text) = True Then FolderBrowserDialog.SelectedPath = txtDefaultLocation.Text
         End If
 
-        FolderBrowserDialog.ShowDialog(Me)
-        ' On Cancel SelectedPath keeps its preset value, so the text stays at the current folder
-        ' or the last one picked.
-        If FolderBrowserDialog.SelectedPath > "" Then
+        ' Cancel does not clear SelectedPath, so the text is rewritten only when the user confirms.
+        If FolderBrowserDialog.ShowDialog(Me) = DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
             txtDefaultLocation.Text = FolderBrowserDialog.SelectedPath
         End If
 

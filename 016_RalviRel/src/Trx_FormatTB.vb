@@ -604,12 +604,9 @@ Public Class Trx_FormatTB
             End If
         End If
 
-        ' The dialog result is not checked here either. On Cancel, SelectedPath keeps the preset
-        ' or previous path, which is copied back below.
-        Me.FolderBrowserDialog1.ShowDialog(Me)
-
+        ' Cancel does not clear SelectedPath, so the text is rewritten only when the user confirms.
         'Next get the path name of the selected folder.  
-        If FolderBrowserDialog1.SelectedPath > "" Then
+        If Me.FolderBrowserDialog1.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath > "" Then
             txtExportLocation.Text = Me.FolderBrowserDialog1.SelectedPath
         Else
             Exit Sub
@@ -717,10 +714,8 @@ Public Class Trx_FormatTB
             Case Is = 1 'set directory button
 
                 ' FolderBrowserDialog1 is shared with btnBrowseExport, so its SelectedPath carries
-                ' over between the two. The dialog result is not checked, so Cancel still writes
-                ' the last selected path into the cell.
-                Me.FolderBrowserDialog1.ShowDialog(Me)
-                If FolderBrowserDialog1.SelectedPath > "" Then
+                ' over between the two; only a confirmed choice is written into the cell.
+                If Me.FolderBrowserDialog1.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog1.SelectedPath > "" Then
                     Me.dgExcel.CurrentCell.Value = Me.FolderBrowserDialog1.SelectedPath
                 End If
 

@@ -158,8 +158,7 @@ Public Class Trx_ImpExp_AdvInterCo_Asso_TELNODOR
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         If rbtnExport.Checked = True Then
-            form.ShowDialog(Me)
-            If form.SelectedPath > "" Then
+            If form.ShowDialog(Me) = DialogResult.OK AndAlso form.SelectedPath > "" Then
                 ' Export goes into an Export subfolder of the chosen folder, e.g. C:\Data gives
                 ' C:\Data\Export.
                 Me.txtDefaultLoc.Text = form.SelectedPath & "\Export"

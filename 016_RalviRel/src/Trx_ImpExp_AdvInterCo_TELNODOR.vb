@@ -133,10 +133,8 @@ Public Class Trx_ImpExp_AdvInterCo_TELNODOR
 #End Region
     Private Sub btnBrowse_Click(sender As System.Object, e As System.EventArgs) Handles btnBrowse.Click
         If rbtnExport.Checked Then
-            form.ShowDialog(Me)
-            If form.SelectedPath > "" Then
+            If form.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso form.SelectedPath > "" Then
                 ' The export always goes into an "Export" subfolder of the chosen folder.
-                ' SelectedPath keeps the earlier choice, so cancelling the dialog can re-apply it.
                 txtDefaultLoc.Text = form.SelectedPath & "\Export"
             End If
         Else

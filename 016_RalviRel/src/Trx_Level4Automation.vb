@@ -39,9 +39,9 @@ Public Class Trx_Level4Automation
 
     Private Sub btnBrowseExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseExport.Click
         ErrorProvider.Clear()
-        Call FolderBrowserDialog.ShowDialog(Me)
-        ' A path is taken only when it is not empty. Otherwise the previous export location stays.
-        If FolderBrowserDialog.SelectedPath > "" Then
+        ' A path is taken only when the user confirms a non-empty one. Otherwise the previous
+        ' export location stays.
+        If FolderBrowserDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
             txtExportLocation.Text = FolderBrowserDialog.SelectedPath
         End If
     End Sub

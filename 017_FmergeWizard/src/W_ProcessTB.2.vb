@@ -46,11 +46,9 @@ Partial Public Class W_ProcessTB
             Else
                 dlgFolder.SelectedPath = dlgFolder.SelectedPath
             End If
-            dlgFolder.ShowDialog(Me)
-
-            ' ShowDialog's result is not read. After Cancel, SelectedPath still holds the
-            ' preselected path and that is written to txtLocation.
-            If dlgFolder.SelectedPath > "" Then
+            ' After Cancel, SelectedPath still holds the preselected path, so txtLocation is set
+            ' only when the user confirms.
+            If dlgFolder.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK AndAlso dlgFolder.SelectedPath > "" Then
                 sPath = dlgFolder.SelectedPath
                 txtLocation.Text = sPath
             End If
