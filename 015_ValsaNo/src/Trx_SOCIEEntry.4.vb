@@ -303,7 +303,7 @@ Partial Public Class Trx_SOCIEEntry
 
         sFinCode = CStr(dgvSummary.dgvData.CurrentRow.Cells("Fin_SOCIE_Code").Value)
 
-        Call RetrieveFormData()
+        If RetrieveFormData() = False Then Exit Sub
 
         ' Set only after the record is retrieved, marking that a loaded record is on screen.
         iDeleteDirty = 1

@@ -28,8 +28,12 @@ Partial Public Class Trx_SOCIEEntry
             If iCurRow > 0 Then
                 ' The code is read before the reload and iCurRow moves only afterwards, so a row
                 ' that fails to read leaves the position unchanged. Any exception is reported.
+                Dim sPrevCode As String = sFinCode
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_SOCIE_Code").Value
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 ' The reload fills controls, so the dirty flag is reset afterwards; moving to a
                 ' record does not count as an edit.
                 mblnDirty = clsData.Modified.No
@@ -46,8 +50,12 @@ Partial Public Class Trx_SOCIEEntry
         Try
             If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then
                 ' The bound is Count - 1, so the last summary row is never passed.
+                Dim sPrevCode As String = sFinCode
                 sFinCode = CStr(dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_SOCIE_Code").Value)
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = clsData.Modified.No
                 iCurRow = iCurRow + 1
             End If
@@ -248,7 +256,7 @@ Partial Public Class Trx_SOCIEEntry
     'Purpose            : Retrieves all data according to the GIFI Code and fills 
     '                   : the entire form with data
     '-----------------------------------------------------------------------------
-    Public Sub RetrieveFormData()
+    Public Function RetrieveFormData() As Boolean
         Try
             ' The progress display runs on a background thread. It is stopped by deactivating
             ' SplashFrom.LoadingCircle1 at the end of the success path and in the Catch.
@@ -319,6 +327,7 @@ Partial Public Class Trx_SOCIEEntry
 
                     'Set Focus
                     cboPeriod.Focus()
+                    RetrieveFormData = True
                 End If
             End With
             Me.bIsLoadForm = False
@@ -335,7 +344,7 @@ Partial Public Class Trx_SOCIEEntry
         End Try
 
 
-    End Sub
+    End Function
 #End Region
     '=============================================================================
     'Purpose            : recompute reconcilation
