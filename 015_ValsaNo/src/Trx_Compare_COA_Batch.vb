@@ -550,11 +550,8 @@ Public Class Trx_Compare_COA_Batch
             End If
         End If
 
-        ' The dialog result is not checked. On cancel, SelectedPath keeps any earlier value, and
-        ' that value is written back.
-        FolderBrowserDialog.ShowDialog(Me)
-
-        If FolderBrowserDialog.SelectedPath > "" Then
+        ' On cancel, SelectedPath keeps any earlier value, so only a confirmed choice is written back.
+        If FolderBrowserDialog.ShowDialog(Me) = DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
             txtImportLocation.Text = FolderBrowserDialog.SelectedPath
         End If
     End Sub

@@ -621,11 +621,8 @@ Public Class Trx_Compare_Expected_Batch
             End If
         End If
 
-        FolderBrowserDialog.ShowDialog(Me)
-
-        ' The dialog result is not checked. On Cancel SelectedPath still holds its preset value,
-        ' which is written back unchanged.
-        If FolderBrowserDialog.SelectedPath > "" Then
+        ' On Cancel SelectedPath still holds an earlier value, so only a confirmed choice is written back.
+        If FolderBrowserDialog.ShowDialog(Me) = DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then
             txtImportLocation.Text = FolderBrowserDialog.SelectedPath
         End If
     End Sub

@@ -535,10 +535,8 @@ Public Class Trx_Compare_TB_Batch
         If IsDBStrNull(txtImportLocation.Text) <> "" Then
             If System.IO.Directory.Exists(txtImportLocation.Text) Then FolderBrowserDialog.SelectedPath = txtImportLocation.Text
         End If
-        FolderBrowserDialog.ShowDialog(Me)
-        ' The text changes only when SelectedPath is non-empty, so an empty path keeps the current
-        ' folder.
-        If FolderBrowserDialog.SelectedPath > "" Then txtImportLocation.Text = FolderBrowserDialog.SelectedPath
+        ' The text changes only on a confirmed, non-empty choice, so Cancel keeps the current folder.
+        If FolderBrowserDialog.ShowDialog(Me) = DialogResult.OK AndAlso FolderBrowserDialog.SelectedPath > "" Then txtImportLocation.Text = FolderBrowserDialog.SelectedPath
     End Sub
 
     Private Sub txtImportLocation_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtImportLocation.TextChanged
