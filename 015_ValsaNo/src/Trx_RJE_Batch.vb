@@ -301,6 +301,7 @@ Public Class Trx_RJE_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
@@ -324,6 +325,7 @@ Public Class Trx_RJE_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
