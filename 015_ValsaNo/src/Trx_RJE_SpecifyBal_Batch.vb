@@ -264,6 +264,7 @@ Public Class Trx_RJE_SpecifyBal_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
         End Try
@@ -284,6 +285,7 @@ Public Class Trx_RJE_SpecifyBal_Batch
             End With
             Exit Sub
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
         End Try
