@@ -469,6 +469,8 @@ Public Class Trx_RJE_SpecifyBal_Entry
             End With
 
         Catch ex As Exception
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
 
