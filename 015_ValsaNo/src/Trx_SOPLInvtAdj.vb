@@ -64,6 +64,8 @@ Public Class Trx_SOPLInvtAdj
             End With
 
         Catch ex As Exception
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -71,6 +73,7 @@ Public Class Trx_SOPLInvtAdj
         '=====================================================================================================
         If Not clsData.gf_ValidateAllowViewForm("SOPLInvAdjTrans", clsData.UserGroupId, False) Then
             Me.Close()
+            Exit Sub
         End If
         validateOpeningYear()
 
@@ -439,11 +442,15 @@ Public Class Trx_SOPLInvtAdj
                         Application.DoEvents()
                         SplashFrom.LoadingCircle1.Active = False
                         Application.DoEvents()
-                        mblnDirty = Modified.NoChanged
+                        If blnSaveSucess = True Then mblnDirty = Modified.NoChanged
                     End If
                 End If
             End With
         Catch ex As Exception
+            bIsLoadForm = False
+            Cursor = Cursors.Default
+            If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -626,11 +633,8 @@ Public Class Trx_SOPLInvtAdj
             cboInvestingCo.Focus()
             mblnDirty = Modified.NoChanged
 
-            ' On leaving the summary, its filter text is remembered unless it is the empty
-            ' placeholder.
-            If dgvSummary.lblFilter.Text = ".........." Then
-                Exit Sub
-            End If
+            ' On leaving the summary, its filter text is remembered; the empty placeholder
+            ' clears the one remembered before.
             lFilter = dgvSummary.lblFilter.Text
         End If
     End Sub
