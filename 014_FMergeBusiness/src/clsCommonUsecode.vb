@@ -392,6 +392,7 @@ Public Class clsCommonUseCode
                 gf_checkOpeningYear = True
             End If
         Catch Exp As Exception
+            gclsError.gf_ErrorHandler(Exp, True)
         End Try
     End Function
 

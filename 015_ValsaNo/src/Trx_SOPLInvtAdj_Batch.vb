@@ -353,6 +353,7 @@ Public Class Trx_SOPLInvtAdj_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
@@ -383,6 +384,7 @@ Public Class Trx_SOPLInvtAdj_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
