@@ -336,7 +336,7 @@ Public Class Trx_SmallBalEli_Batch
 
                 pclsTrxSmallBalEliBatch = Nothing
             Catch ex As Exception
-
+                gclsError.gf_ErrorHandler(ex)
             End Try
 
         Finally
@@ -370,7 +370,7 @@ Public Class Trx_SmallBalEli_Batch
 
                 pclsTrxSmallBalEliBatch = Nothing
             Catch ex As Exception
-
+                gclsError.gf_ErrorHandler(ex)
             End Try
 
         Finally
@@ -447,7 +447,7 @@ Public Class Trx_SmallBalEli_Batch
                                                                                                         , cboExclList.TextChanged _
                                                                                                         , cboGrpAllocateSegment.TextChanged _
                                                                                                         , txtMaxThres.TextChanged _
-                                                                                                        , cboPostAccCode.TextChanged, txtMaxThres.TextChanged
+                                                                                                        , cboPostAccCode.TextChanged, txtMinThres.TextChanged
         ErrorProvider.Clear()
         mblnDirty = Modified.Modified
     End Sub
