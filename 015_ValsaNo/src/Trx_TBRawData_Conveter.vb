@@ -387,13 +387,14 @@ Public Class Trx_TBRawData_Conveter
                                                       chkExcludeZeroAmtNotRE, chkDoNotExport, txtMinThres, txtMaxThres, Me.Name, _
                                                       chkUseTBFormatProfile) Then
                             ' The form closes only when the security check, validation and save
-                            ' all succeed. An exception is swallowed and the form stays open.
+                            ' all succeed. An exception is shown and the form stays open.
                             Me.Close()
                         End If
                     End If
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -428,6 +429,7 @@ Public Class Trx_TBRawData_Conveter
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -764,6 +766,7 @@ Public Class Trx_TBRawData_Conveter
             .Text = "TB Format Profile Setup"
             ' The profile form is modal, and this form is blocked until it closes.
             .ShowDialog()
+            .Dispose()
         End With
     End Sub
 
