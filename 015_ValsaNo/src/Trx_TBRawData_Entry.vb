@@ -88,7 +88,8 @@ Public Class Trx_TBRawData_Entry
             mblnDirty = clsData.Modified.No
             bIsLoadForm = False
         Catch ex As Exception
-
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
        
     End Sub
@@ -161,7 +162,7 @@ Public Class Trx_TBRawData_Entry
     ''' </summary>
     Private Sub dgvMapping_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMapping.CellClick
         Dim sEntCode As String
-        Dim FrmMC2COA As Trx_Common_COAReferenceList
+        Dim FrmMC2COA As Trx_Common_COAReferenceList = Nothing
         If e.RowIndex <> -1 Then
             If Me.dgvMapping.SelectedCells.Count > 0 Then
                 If e.ColumnIndex = 7 Then
@@ -211,9 +212,12 @@ Public Class Trx_TBRawData_Entry
                             bIsLoadForm = False
                         End If
                         FrmMC2COA.Close()
+                        FrmMC2COA.Dispose()
                         FrmMC2COA = Nothing
                     Catch ex As Exception
-                        ' do nothing
+                        bIsLoadForm = False
+                        If FrmMC2COA IsNot Nothing Then FrmMC2COA.Dispose()
+                        gclsError.gf_ErrorHandler(ex)
                     End Try
                 End If
             End If
@@ -314,8 +318,8 @@ Public Class Trx_TBRawData_Entry
     End Sub
     ''' <summary>
     ''' Recomputes the equity movement columns for one row from debit (3), credit (4) and rate (5).
-    ''' It acts only when column 2 holds text. If column 2 is empty, the rate is reset to 0 so the
-    ''' row carries no value.
+    ''' It acts only when column 2 holds text. If column 2 is empty, the rate and both amounts
+    ''' are reset to 0 so the row carries no value.
     ''' </summary>
     Private Sub ForexComputation(ByVal iRows As Integer)
         If clsExtended.IsDBStrNull(Me.dgvTBForex.Rows(iRows).Cells(2).Value) > "" Then
@@ -336,6 +340,8 @@ Public Class Trx_TBRawData_Entry
             Me.dgvTBForex.Rows(iRows).Cells(7).Value = Format((clsExtended.IsDBNumberNull(Me.dgvTBForex.Rows(iRows).Cells(4).Value) * clsExtended.IsDBNumberNull(Me.dgvTBForex.Rows(iRows).Cells(5).Value)), pclsWProcessOBTB.FinmergeIntegerFormat)
         Else
             Me.dgvTBForex.Rows(iRows).Cells(5).Value = 0
+            Me.dgvTBForex.Rows(iRows).Cells(6).Value = 0
+            Me.dgvTBForex.Rows(iRows).Cells(7).Value = 0
         End If
     End Sub
     ''' <summary>
@@ -564,7 +570,8 @@ Public Class Trx_TBRawData_Entry
                 End If
             End With
         Catch ex As Exception
-
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
        
     End Sub
