@@ -163,7 +163,7 @@ Public Class Trx_TBRawData_OBTBEntry
     End Sub
 
     Private Sub dgvMapping_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMapping.CellClick
-        Dim frm As Trx_Common_COAReferenceList
+        Dim frm As Trx_Common_COAReferenceList = Nothing
 
         If e.RowIndex = -1 Then
             Exit Sub
@@ -215,9 +215,11 @@ Public Class Trx_TBRawData_OBTBEntry
                 End If
 
                 frm.Close()
+                frm.Dispose()
                 frm = Nothing
 
             Catch ex As Exception
+                If frm IsNot Nothing Then frm.Dispose()
             End Try
         End If
 
