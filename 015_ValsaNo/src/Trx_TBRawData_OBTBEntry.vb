@@ -96,6 +96,8 @@ Public Class Trx_TBRawData_OBTBEntry
             bIsLoadForm = False
 
         Catch ex As Exception
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -219,7 +221,9 @@ Public Class Trx_TBRawData_OBTBEntry
                 frm = Nothing
 
             Catch ex As Exception
+                bIsLoadForm = False
                 If frm IsNot Nothing Then frm.Dispose()
+                gclsError.gf_ErrorHandler(ex)
             End Try
         End If
 
@@ -570,6 +574,8 @@ Public Class Trx_TBRawData_OBTBEntry
                 End If
             End With
         Catch ex As Exception
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
