@@ -326,7 +326,7 @@ Public Class Trx_TBRawData_OBTBEntry
     ''' rate in column 5, formatted with the integer format.
     ''' </summary>
     Private Sub ForexComputation(ByVal iRows As Integer)
-        ' Without an account in column 2 the row is not computed, and its rate is reset to 0.
+        ' Without an account in column 2 the row is not computed: its rate and amounts are set to 0.
         If IsDBStrNull(dgvTBForex.Rows(iRows).Cells(2).Value) > "" Then
 
             '------ validate first, based on CR/DR Amount-----------------'
@@ -348,6 +348,8 @@ Public Class Trx_TBRawData_OBTBEntry
             dgvTBForex.Rows(iRows).Cells(7).Value = Format(IsDBNumberNull(dgvTBForex.Rows(iRows).Cells(4).Value) * IsDBNumberNull(dgvTBForex.Rows(iRows).Cells(5).Value), pclsWProcessOBTB.FinmergeIntegerFormat)
         Else
             dgvTBForex.Rows(iRows).Cells(5).Value = 0
+            dgvTBForex.Rows(iRows).Cells(6).Value = 0
+            dgvTBForex.Rows(iRows).Cells(7).Value = 0
         End If
     End Sub
 

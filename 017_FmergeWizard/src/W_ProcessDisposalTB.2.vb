@@ -393,6 +393,8 @@ Partial Public Class W_ProcessDisposalTB
             Me.dgvTBForex.Rows(iRows).Cells(7).Value = Format(clsExtended.IsDBNumberNull(Me.dgvTBForex.Rows(iRows).Cells(4).Value) * clsExtended.IsDBNumberNull(Me.dgvTBForex.Rows(iRows).Cells(5).Value), pclsWProcessOBTB.FinmergeIntegerFormat) 'Closing Forex * Exch Rate
         Else
             Me.dgvTBForex.Rows(iRows).Cells(5).Value = 0
+            Me.dgvTBForex.Rows(iRows).Cells(6).Value = 0
+            Me.dgvTBForex.Rows(iRows).Cells(7).Value = 0
         End If
     End Sub
 

@@ -329,6 +329,8 @@ Partial Public Class W_ProcessOBTB
             dgvTBForex.Rows(iRows).Cells(7).Value = Format(IsDBNumberNull(dgvTBForex.Rows(iRows).Cells(4).Value) * IsDBNumberNull(dgvTBForex.Rows(iRows).Cells(5).Value), pclsWProcessOBTB.FinmergeIntegerFormat)
         Else
             dgvTBForex.Rows(iRows).Cells(5).Value = 0
+            dgvTBForex.Rows(iRows).Cells(6).Value = 0
+            dgvTBForex.Rows(iRows).Cells(7).Value = 0
         End If
     End Sub
 

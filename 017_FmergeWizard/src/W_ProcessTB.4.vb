@@ -402,8 +402,8 @@ Partial Public Class W_ProcessTB
     End Sub
     Private Sub ForexComputation(ByVal iRows As Integer)
 
-        ' Amounts and rates are computed only when column 2 is non-empty. Otherwise the rate is
-        ' reset to 0 and the converted cells are left as they are.
+        ' Amounts and rates are computed only when column 2 is non-empty. Otherwise the rate and
+        ' the converted cells are reset to 0.
         If clsExtended.IsDBStrNull(dgvTBForex.Rows(iRows).Cells(2).Value) > "" Then
             ' Zero or negative amounts are cleared. Because CDbl(Nothing) is 0, the next lines
             ' redisplay them as a formatted zero.
@@ -425,6 +425,8 @@ Partial Public Class W_ProcessTB
 
         Else
             dgvTBForex.Rows(iRows).Cells(5).Value = 0
+            dgvTBForex.Rows(iRows).Cells(6).Value = 0
+            dgvTBForex.Rows(iRows).Cells(7).Value = 0
 
         End If
 
