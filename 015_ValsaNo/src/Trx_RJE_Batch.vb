@@ -26,7 +26,10 @@ Public Class Trx_RJE_Batch
         mblnDirty = FMergeBusiness.clsData.Modified.No
 
         ' The form is closed for user groups without view rights on "RJETranx".
-        If Not FMergeBusiness.clsData.gf_ValidateAllowViewForm("RJETranx", FMergeBusiness.clsData.UserGroupId, False) Then Me.Close()
+        If Not FMergeBusiness.clsData.gf_ValidateAllowViewForm("RJETranx", FMergeBusiness.clsData.UserGroupId, False) Then
+            Me.Close()
+            Exit Sub
+        End If
 
         validateOpeningYear()
     End Sub

@@ -37,6 +37,7 @@ Public Class Trx_SOPLInvtAdj_Batch
         Dim blnIsValid As Boolean = clsData.gf_ValidateAllowViewForm("BatchSOPLInvAdjTrans", clsData.UserGroupId)
         If blnIsValid = False Then
             Me.Close()
+            Exit Sub
         End If
         validateOpeningYear()
         ' Transactions are not allowed when the transaction year type is yearly.
