@@ -75,17 +75,19 @@ Public Class Trx_RJE_SpecifyBal_Entry
             mblnDirty = Modified.No
             bIsLoadForm = False
 
-            'First validate whether the user is a valid one and has the right to access the form
-            '******************************** Step 1: Allow View Right *****************************************
-            blnAllow = gf_ValidateAllowViewForm("RJETranx", UserGroupId, False)
-            ' Users without view rights for "RJETranx" have the form closed right after loading.
-            ' Any exception in Load is swallowed.
-            If blnAllow = False Then
-                Me.Close()
-            End If
-
         Catch ex As Exception
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
+
+        'First validate whether the user is a valid one and has the right to access the form
+        '******************************** Step 1: Allow View Right *****************************************
+        blnAllow = gf_ValidateAllowViewForm("RJETranx", UserGroupId, False)
+        ' Users without view rights for "RJETranx" have the form closed right after loading, also
+        ' when loading failed.
+        If blnAllow = False Then
+            Me.Close()
+        End If
 
     End Sub
 
