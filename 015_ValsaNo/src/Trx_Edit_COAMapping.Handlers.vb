@@ -182,7 +182,7 @@ Partial Public Class Trx_Edit_COAMapping
     ''' from the chart of account reference list and maps the row to it.
     ''' </summary>
     Private Sub dgvMapping_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMapping.CellClick
-        Dim FrmMC2COA As Trx_Common_COAReferenceList
+        Dim FrmMC2COA As Trx_Common_COAReferenceList = Nothing
         If e.RowIndex = -1 Or dgvMapping.SelectedCells.Count <= 0 Then Exit Sub
 
         iMappingDGVSelectRowIndex = e.RowIndex
@@ -218,8 +218,12 @@ Partial Public Class Trx_Edit_COAMapping
                     bIsLoadForm = False
                 End If
                 FrmMC2COA.Close()
+                FrmMC2COA.Dispose()
                 FrmMC2COA = Nothing
             Catch ex As Exception
+                bIsLoadForm = False
+                If FrmMC2COA IsNot Nothing Then FrmMC2COA.Dispose()
+                gclsError.gf_ErrorHandler(ex)
             End Try
         End If
     End Sub
