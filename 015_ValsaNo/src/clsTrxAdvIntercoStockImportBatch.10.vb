@@ -10,7 +10,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
     ''' Returns the quantity already imported in earlier periods of the same financial year for this
     ''' entity, stock code, price and dealing entity. It reads the selling table when blnSell is
     ''' True and the purchase table otherwise. Rows with a manual rate or manual value are left out.
-    ''' Returns 0 when nothing matches or on error.
+    ''' Returns 0 when nothing matches; an error is passed to the caller.
     ''' </summary>
     Private Function gf_RetrievePreviousYTD( _
                     ByRef blnSell As Boolean, _
@@ -83,8 +83,8 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
             Return dblPrevYtd
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
-            Return 0
+            ' The error is passed to gf_InitializeYTDMov, which logs it and returns False.
+            Throw
         End Try
     End Function
 
