@@ -439,6 +439,7 @@ Public Class Trx_InvTELNODOR_AssoBatch
         Dim dblTotalDebit As Double
         Dim sGroupRemark As String
         Dim dblTotalCredit As Double
+        Dim blnTransOpen As Boolean
 
         Dim sAgrGroup As String, sGrpRemark As String, sGroupBy As String
         Dim sReportName As String, sFormName As String, sAssemblyName As String, sNameSpace As String
@@ -511,6 +512,7 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                             ' except for the Progress and Status columns.
                                             .Rows(iIncomeRow).Cells("InvetingCoDesc").Selected = True
                                             sSalesNInsertRqt = ""
+                                            sIncomeSelected = ""
                                             sUPDNCI = ""
                                             sRatioNCI = "0,"
                                             blnSuccess = True
@@ -521,6 +523,7 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                             ' data retrieval succeeds. The balance check and the
                                             ' journal step both come after that commit.
                                             gf_BeginTrans()
+                                            blnTransOpen = True
 
                                             ' The row that opens a group collects itself and every
                                             ' later row that is selected, has GroupBy set, has the
@@ -652,8 +655,8 @@ Public Class Trx_InvTELNODOR_AssoBatch
 
                                                     End If
                                                 End If
-                                                sGrpRemark = .Rows(iIncomeRow).Cells("Item").Value
-                                                sGroupRemark = .Rows(iIncomeRow).Cells("Remark").Value
+                                                sGrpRemark = IsDBStrNull(.Rows(iIncomeRow).Cells("Item").Value)
+                                                sGroupRemark = IsDBStrNull(.Rows(iIncomeRow).Cells("Remark").Value)
                                             End If
 
                                             If sUPDNCI.Length > 0 Then sUPDNCI = sUPDNCI.Remove(sUPDNCI.Length - 1)
@@ -708,6 +711,8 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                                     ' An empty or unbalanced result therefore stays
                                                     ' committed, and only the journal step is skipped.
                                                     gf_CommitTrans()
+                                                    blnTransOpen = False
+                                                    dblTotalDebit = 0 : dblTotalCredit = 0
                                                     TotalBalance(dblTotalDebit, dblTotalCredit)
                                                     ' All-zero totals only set a status. blnSuccess
                                                     ' stays True, so the journal step still runs if
@@ -788,10 +793,12 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                                     End If
                                                 Else
                                                     gf_CommitTrans()
+                                                    blnTransOpen = False
                                                 End If
 
                                             Else
                                                 gf_RollbackTrans()
+                                                blnTransOpen = False
                                             End If
 
                                             Activate()
@@ -824,6 +831,8 @@ Public Class Trx_InvTELNODOR_AssoBatch
             Me.Refresh()
 
         Finally
+            ' A group's transaction still open after an error is rolled back here.
+            If blnTransOpen Then gf_RollbackTrans()
             Me.Cursor = Cursors.Default
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
