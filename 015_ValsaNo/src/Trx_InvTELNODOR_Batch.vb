@@ -460,6 +460,7 @@ Public Class Trx_InvTELNODOR_Batch
         Dim sInvTELNODORTrnsID As String
         Dim sUsedNCI As String
         Dim sDefaultRemark As String
+        Dim blnTransOpen As Boolean
 
         'to verify user's usersecurities        
         If Not pclsTrxInvtranSetupBatch.gf_ValidateBatchProcessUserSecurities Then
@@ -545,6 +546,7 @@ Public Class Trx_InvTELNODOR_Batch
                                             ' batch data retrieval all pass; any earlier failure
                                             ' ends in a rollback below.
                                             FMergeBusiness.clsConnection.gf_BeginTrans()
+                                            blnTransOpen = True
                                             ' Grouped rows use the header default aggregate code
                                             ' and remark. All selected GroupBy rows of the same
                                             ' investing company that are still at Progress 0 go
@@ -630,6 +632,13 @@ Public Class Trx_InvTELNODOR_Batch
                                                         End If
                                                     Next
                                                 End If
+                                                ' A failed group marks all its rows, so that its later rows
+                                                ' do not start a group of their own.
+                                                If Not blnNoError Then
+                                                    For j = 0 To sArrID.Length - 1
+                                                        dgvDetails.Rows(sArrID(j)).Cells("Select").ErrorText = dgvDetails.Rows(iRow).Cells("Status").Value
+                                                    Next
+                                                End If
                                             Else 'No GroupBy
                                                 sInvTELNODORTrnsID = iRow
 
@@ -676,8 +685,8 @@ Public Class Trx_InvTELNODOR_Batch
                                                 ' An ungrouped row takes its aggregate code and
                                                 ' remark from its own Item and Remark cells instead
                                                 ' of the header fields.
-                                                sAggregateCode = dgvDetails.Rows(iRow).Cells("Item").Value
-                                                sDefaultRemark = dgvDetails.Rows(iRow).Cells("Remark").Value
+                                                sAggregateCode = clsExtended.IsDBStrNull(dgvDetails.Rows(iRow).Cells("Item").Value)
+                                                sDefaultRemark = clsExtended.IsDBStrNull(dgvDetails.Rows(iRow).Cells("Remark").Value)
                                             End If
 
                                             'Retrieve raw data using investing company principal currency and combine #0 code base
@@ -736,6 +745,7 @@ Public Class Trx_InvTELNODOR_Batch
                                                     ' the journal form, so a row that fails those later
                                                     ' checks keeps what this transaction saved.
                                                     FMergeBusiness.clsConnection.gf_CommitTrans()
+                                                    blnTransOpen = False
 
                                                     'Check total debt n cre only insert rows more than zero
                                                     Dim dblTotalDebit As Double = 0.0, dblTotalCredit As Double = 0.0
@@ -820,9 +830,11 @@ Public Class Trx_InvTELNODOR_Batch
                                                     End If
                                                 Else
                                                     FMergeBusiness.clsConnection.gf_RollbackTrans()
+                                                    blnTransOpen = False
                                                 End If
                                             Else
                                                 FMergeBusiness.clsConnection.gf_RollbackTrans()
+                                                blnTransOpen = False
                                             End If
                                             Activate()
                                             Application.DoEvents()
@@ -850,6 +862,8 @@ Public Class Trx_InvTELNODOR_Batch
             Me.BringToFront()
             Me.Refresh()
         Finally
+            ' A row's or group's transaction still open after an error is rolled back here.
+            If blnTransOpen Then FMergeBusiness.clsConnection.gf_RollbackTrans()
             Me.Cursor = Cursors.Default
             Application.DoEvents()
             ' This runs on every exit path and switches off the loading indicator shown by the
@@ -1007,7 +1021,8 @@ Public Class Trx_InvTELNODOR_Batch
     ''' message is shown as the status on a yellow background and leaves Progress unchanged.
     ''' </summary>
     Private Sub StatusProgress(ByRef sRow As String, ByRef sStatusMsg As String, Optional ByRef blnComplete As Boolean = False)
-        Dim sRowId As String() = sRow.Split(",")
+        ' A group's list still ends in a comma while its rows are being collected.
+        Dim sRowId As String() = sRow.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
 
         Me.BringToFront()
         Dim iRow As Integer
