@@ -470,8 +470,8 @@ Public Class Trx_InvTELNODOR_AssoBatch
         Try
             ' Progress 0 marks a row as pending, and the loop below picks up only pending rows.
             ' Rows already handled in an earlier group carry a non-zero Progress and are skipped.
-            ' A group that fails before its first progress step leaves all its rows at 0, so its
-            ' later members come up again as group heads.
+            ' A group that fails before its first progress step gives all its rows Select error
+            ' text, so its later members are skipped too.
             With dgvDetails
                 For iRow = 0 To .Rows.Count - 1
                     .Rows(iRow).Cells("Status").Value = ""
@@ -614,6 +614,13 @@ Public Class Trx_InvTELNODOR_AssoBatch
 
                                                     Next
 
+                                                End If
+                                                ' A failed group marks all its rows, so that its later rows
+                                                ' do not start a group of their own.
+                                                If Not blnSuccess Then
+                                                    For iIncomeRowIndex = 0 To sArrIncomeRowIndex.Length - 1
+                                                        .Rows(sArrIncomeRowIndex(iIncomeRowIndex)).Cells("Select").ErrorText = .Rows(iIncomeRow).Cells("Status").Value
+                                                    Next
                                                 End If
                                             Else
                                                 sIncomeSelected = iIncomeRow

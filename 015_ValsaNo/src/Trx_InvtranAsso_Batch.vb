@@ -464,6 +464,7 @@ Public Class Trx_InvtranAsso_Batch
         Me.Refresh()
 
         Dim thrProcessBar As Threading.Thread
+        Dim blnTransOpen As Boolean
         thrProcessBar = Nothing
         thrProcessBar = New Threading.Thread(AddressOf BackgroundProcessBar)
         Me.Cursor = Cursors.WaitCursor
@@ -530,7 +531,7 @@ Public Class Trx_InvtranAsso_Batch
                                                 ' either a single row or a row plus every later
                                                 ' grouped row of the same investing company. It is
                                                 ' committed or rolled back below.
-                                                gf_BeginTrans()
+                                                gf_BeginTrans() : blnTransOpen = True
                                                 ' Grouped rows take Item and Remark from the batch
                                                 ' defaults, not from the row. Every later row that
                                                 ' is selected, pending, error-free, GroupBy and has
@@ -599,6 +600,13 @@ Public Class Trx_InvtranAsso_Batch
                                                                 StatusProgress(SelectBatchIndex, resourcesError.GetString("TaxMovementCalculateFail")) : blnIsError = False
                                                                 Activate() : Application.DoEvents() : Me.BringToFront() : Activate()
                                                             End If
+                                                        Next
+                                                    End If
+                                                    ' A failed group marks all its rows, so that its later rows
+                                                    ' do not start a group of their own.
+                                                    If Not blnIsError Then
+                                                        For iIndex = 0 To sBatchIndex.Length - 1
+                                                            .Rows(sBatchIndex(iIndex)).Cells("Select").ErrorText = .Rows(iRow).Cells("Status").Value
                                                         Next
                                                     End If
                                                 Else
@@ -699,15 +707,15 @@ Public Class Trx_InvtranAsso_Batch
                                                         dblCredit = 0 : dblDebit = 0
                                                         TotalBalance(dblCredit, dblDebit)
                                                         If dblCredit = 0 And dblDebit = 0 Then
-                                                            gf_CommitTrans()
+                                                            gf_CommitTrans() : blnTransOpen = False
                                                             StatusProgress(SelectBatchIndex, "No data to process")
                                                         Else
                                                             If IsDBNumberNull(dblCredit) <> IsDBNumberNull(dblDebit) Then
-                                                                gf_RollbackTrans()
+                                                                gf_RollbackTrans() : blnTransOpen = False
                                                                 StatusProgress(SelectBatchIndex, resourcesError.GetString("TotalDebCreNotBalance")) : blnIsError = False
                                                                 Activate() : Application.DoEvents() : Me.BringToFront() : Activate()
                                                             Else
-                                                                gf_CommitTrans()
+                                                                gf_CommitTrans() : blnTransOpen = False
                                                             End If
 
                                                             If blnIsError Then
@@ -785,10 +793,10 @@ Public Class Trx_InvtranAsso_Batch
                                                             End If
                                                         End If
                                                     Else
-                                                        gf_RollbackTrans()
+                                                        gf_RollbackTrans() : blnTransOpen = False
                                                     End If
                                                 Else
-                                                    gf_RollbackTrans()
+                                                    gf_RollbackTrans() : blnTransOpen = False
                                                 End If
 
                                                 Activate() : Application.DoEvents() : Me.BringToFront() : Activate()
@@ -817,6 +825,8 @@ Public Class Trx_InvtranAsso_Batch
             Me.BringToFront()
             Me.Refresh()
         Finally
+            ' A unit's transaction still open after an error is rolled back here.
+            If blnTransOpen Then gf_RollbackTrans()
             Me.Cursor = Cursors.Default
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
