@@ -997,7 +997,8 @@ Public Class Trx_InvTELNODOR_AssoBatch
     Private Sub StatusProgress(ByRef sRow As String, ByRef sStatusMsg As String, Optional ByRef blnComplete As Boolean = False)
         Dim iSelectedReqRow() As String
         Dim iRow As Integer
-        iSelectedReqRow = sRow.Split(",")
+        ' A group's list still ends in a comma while its rows are being collected.
+        iSelectedReqRow = sRow.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
         Me.BringToFront()
         For iRow = 0 To iSelectedReqRow.Length - 1
             If sStatusMsg = "" Then

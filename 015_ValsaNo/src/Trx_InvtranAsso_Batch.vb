@@ -959,7 +959,8 @@ Public Class Trx_InvtranAsso_Batch
     ''' yellow with Progress unchanged, so a failed row stays below 100.
     ''' </summary>
     Private Sub StatusProgress(ByRef sRow As String, ByRef sStatusMsg As String, Optional ByRef blnComplete As Boolean = False)
-        Dim item() As String = sRow.Split(",")
+        ' A group's list still ends in a comma while its rows are being collected.
+        Dim item() As String = sRow.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
         Me.BringToFront()
         For i As Integer = 0 To item.Length - 1
             If sStatusMsg = "" Then
