@@ -22,7 +22,8 @@ Partial Public Class clsAutomationIntercoOffset
     ''' <summary>
     ''' Builds the template for the entity in row intRow of dgvDetail and the period in cboPeriod.
     ''' Returns True on success, or False with sErrorMsg set when the file exists and reimport is
-    ''' not allowed, on any exception, or when the audit insert fails.
+    ''' not allowed, when the export data cannot be loaded, on any exception, or when the audit
+    ''' insert fails.
     ''' </summary>
     Public Function gf_ExportTemplate(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, _
                                       ByRef cboPeriod As DrateTix.FMerge_LookUp, _
@@ -69,7 +70,10 @@ Partial Public Class clsAutomationIntercoOffset
             'delete old dataset before population of new data
             Me.gf_ClearDatatable()
             'initialize excel program and establish dataset population
-            gf_InitializeExcel(sExportOption, cboPeriod, sEntityCode, sErrorMsg)
+            If Not gf_InitializeExcel(sExportOption, cboPeriod, sEntityCode, sErrorMsg) Then
+                clsExtended.gf_KillExcelProcess(xlsApplication, xlsWorkBook)
+                Return False
+            End If
 
             sExportFileName = clsExtended.IsDBStrNull(dgvDetail.Rows(intRow).Cells("FileName").Value)
 

@@ -228,8 +228,9 @@ Partial Public Class clsAutomationIntercoOffset
 
         Catch ex As Exception
             ' Any failure ends here with False, such as a missing prepared table or column, or a
-            ' parameter that cannot be converted. sErrorMsg is left unchanged; only a wrong table
-            ' count sets a message.
+            ' parameter that cannot be converted; sErrorMsg takes its message.
+            gclsError.gf_ErrorHandler(ex, False)
+            sErrorMsg = ex.Message
             blnStoreData = False
         End Try
 ExitLine:
@@ -506,7 +507,7 @@ ExitLine:
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
