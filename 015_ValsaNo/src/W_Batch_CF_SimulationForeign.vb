@@ -781,9 +781,9 @@ Public Class W_Batch_CF_SimulationForeign
 
     ''' <summary>
     ''' Any change in these controls clears validation marks and flags unsaved changes. Toggling
-    ''' chkHideSubEntityNoData or cboPeriod alone leaves mblnDirty unchanged.
+    ''' cboPeriod alone leaves mblnDirty unchanged.
     ''' </summary>
-    Private Sub obj_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkHideVariance.CheckedChanged, txtImportLocation.TextChanged, cboLevel.TextChanged, cboMethod.TextChanged, chkExcludeErrorTrackingWS.CheckedChanged
+    Private Sub obj_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkHideVariance.CheckedChanged, chkHideSubEntityNoData.CheckedChanged, txtImportLocation.TextChanged, cboLevel.TextChanged, cboMethod.TextChanged, chkExcludeErrorTrackingWS.CheckedChanged
         objError.Clear()
         mblnDirty = clsData.Modified.Yes
     End Sub
