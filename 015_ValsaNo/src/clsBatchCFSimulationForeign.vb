@@ -194,7 +194,7 @@ Public Class clsBatchCFSimulationForeign
 
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -665,7 +665,7 @@ ExitFunc:
                 End With
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
@@ -1209,8 +1209,8 @@ ExitFunc:
                     End If
                 Next
             Catch ex As Exception
-                ' prevent throw
-                clsExtended.gf_KillExcelProcess(objExcel, ObjWb)
+                ' The outer handler reports the error and closes Excel.
+                Throw
             End Try
 
             'Select the sheet and freeze the pane
