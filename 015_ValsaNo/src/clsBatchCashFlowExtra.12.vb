@@ -237,7 +237,7 @@ Partial Public Class clsBatchCashFlowExtra
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
