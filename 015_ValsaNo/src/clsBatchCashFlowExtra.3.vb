@@ -68,6 +68,7 @@ Partial Public Class clsBatchCashFlowExtra
 
             If Not gf_InitializeExcel(rptDs, strMainEntity, bolEntityIsGroup, strMVCFGroupVSEntity, cboPeriod, sErrorMsg) Then
                 gf_LoadReport = False
+                gf_KillExcelProcess(xlApp, xlWb)
                 Exit Function
             End If
 
