@@ -234,6 +234,7 @@ Public Class clsBatchCashFlowSimulation
             Next
             Return True
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
     End Function
@@ -415,6 +416,7 @@ Public Class clsBatchCashFlowSimulation
             Next
             Return True
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
     End Function
