@@ -2,7 +2,8 @@ Imports DrateTix
 
 ''' <summary>
 ''' The domestic cash flow simulation batch: its screen is built with its controls, and a batch
-''' runs only when a sub-group or entity row is ticked.
+''' runs only when a sub-group or entity row is ticked. On it and on the foreign batch, every
+''' setting saved with the batch marks the batch modified.
 ''' </summary>
 Public Class CashFlowSimulationBatchTests
 
@@ -35,6 +36,18 @@ Public Class CashFlowSimulationBatchTests
 
         dgvDetails.Rows(1).Cells("Select").Value = True
         Assert.True(clsBatch.gf_Validate(objError, dgvDetails, cboBatch, txtLocation, cboPeriod, cboLevel, cboMethod, "Process"))
+    End Sub
+
+    <Fact>
+    Public Sub TogglingHideSubEntityMarksTheBatchModified()
+        For Each frm As Form In New Form() {New ValsaNo.W_Batch_CashFlow_Simulation, New ValsaNo.W_Batch_CF_SimulationForeign}
+            Using frm
+                Dim chk As CheckBox = CType(frm.Controls.Find("chkHideSubEntityNoData", True)(0), CheckBox)
+                chk.Checked = Not chk.Checked
+                Dim fDirty As Reflection.FieldInfo = frm.GetType().GetField("mblnDirty", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                Assert.Equal(FMergeBusiness.clsData.Modified.Dirty, CType(fDirty.GetValue(frm), FMergeBusiness.clsData.Modified))
+            End Using
+        Next
     End Sub
 
 End Class
