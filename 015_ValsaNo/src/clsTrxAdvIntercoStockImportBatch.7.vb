@@ -113,6 +113,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
             End If
             errApp.DisplayAlerts = True
             Call gf_KillExcelProcess(errApp, errWb)
+            gf_ExportErrorWorkSheet = True
 
         Catch ex As Exception
 
