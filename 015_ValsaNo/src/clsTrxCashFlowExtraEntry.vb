@@ -1216,8 +1216,9 @@ Public Class clsTrxCashFlowExtraEntry
                 End If
             End With
             dsCommon = Nothing
+            gf_RetrieveRecords = True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
 
