@@ -787,6 +787,7 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                                                 ' every row in the group, and that status is then
                                                                 ' overwritten by the completing call below.
                                                                 sItemList = Inst.gf_LoadWizardResultBatch()
+                                                                Inst.Dispose()
 
                                                                 If sItemList <> "" Then StatusProgress(sIncomeSelected, sItemList)
 

@@ -818,6 +818,7 @@ Public Class Trx_InvTELNODOR_Batch
 
                                                                     'Check has calling error recorded from called form. Eg. Sum of tax percentage in F.S. item must equal to 100%
                                                                     message = CallByName(frmCallObject, "gf_LoadWizardResultBatch", CallType.Method)
+                                                                    frmCallObject.Dispose()
                                                                     'Record sccueessful but has error occur
                                                                     If Not message = "" Then
                                                                         StatusProgress(sInvTELNODORTrnsID, message)

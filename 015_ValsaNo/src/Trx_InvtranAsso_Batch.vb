@@ -780,6 +780,7 @@ Public Class Trx_InvtranAsso_Batch
                                                                         ' Call the custom initialize method (if there is one).
                                                                         Me.BringToFront()
                                                                         strStatus = CallByName(myIns, "gf_LoadWizardResultBatch", CallType.Method)
+                                                                        myIns.Dispose()
 
                                                                         If strStatus <> "" Then
                                                                             StatusProgress(SelectBatchIndex, strStatus, False)

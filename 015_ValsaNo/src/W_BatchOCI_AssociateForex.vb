@@ -494,6 +494,7 @@ Public Class W_BatchOCI_AssociateForex
 
                                     Me.BringToFront()
                                     strErr = rclsOthersComprehensiveIcome.gf_LoadWizardResultBatch
+                                    rclsOthersComprehensiveIcome.Dispose()
                                     If strErr <> "" Then
                                         'progress bar
                                         .Rows(iCount).Cells("Progress").Value = 0
