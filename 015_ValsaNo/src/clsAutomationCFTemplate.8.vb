@@ -223,6 +223,8 @@ Partial Public Class clsAutomationCFTemplate
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedCFMainCat = False
         End Try
     End Function
@@ -375,6 +377,8 @@ Partial Public Class clsAutomationCFTemplate
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedCFSubCat = False
         End Try
     End Function
@@ -460,6 +464,7 @@ Partial Public Class clsAutomationCFTemplate
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             gf_ValidatedCFTempCodeDesc = False
         End Try
     End Function
@@ -552,6 +557,8 @@ Partial Public Class clsAutomationCFTemplate
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedCFHeaderMov = False
         End Try
     End Function
@@ -662,7 +669,7 @@ Partial Public Class clsAutomationCFTemplate
                     ' Fin_HeaderCode is unquoted here, unlike the other filters. An empty
                     ' sFinHeaderCode makes the filter invalid, so Select throws. The Catch then
                     ' returns False with iErrorType still 0, and the caller logs both cells with
-                    ' an empty message. Show is compared with the text 'True', so only detail rows
+                    ' the exception's message. Show is compared with the text 'True', so only detail rows
                     ' with Show set will pass.
                     dtRow = .Select("Fin_HeaderCode = " & sFinHeaderCode & " AND Show='True' AND Fin_SubCategoryCode = '" & sFinSubCategoryCode & "' AND TransactionHeaderCode = '" & sCheckCode & "'")
                     If dtRow.Length = 0 Then
@@ -697,6 +704,8 @@ Partial Public Class clsAutomationCFTemplate
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            sReturnMsg = ex.Message
             gf_ValidatedCFTransactionHeaderMov = False
         End Try
     End Function
