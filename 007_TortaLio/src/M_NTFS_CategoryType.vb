@@ -287,10 +287,6 @@ Public Class M_NTFS_CategoryType
         Else
             txtMainCategoryCode.Focus()
             mblnDirty = 0
-            ' Keep the last real filter rather than storing the placeholder.
-            If dgvSummary.lblFilter.Text = ".........." Then
-                Exit Sub
-            End If
             lFilter = dgvSummary.lblFilter.Text
         End If
     End Sub

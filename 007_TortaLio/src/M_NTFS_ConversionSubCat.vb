@@ -777,11 +777,8 @@ Public Class M_NTFS_ConversionSubCat
             Me.cboNTFSConversion.Focus()
             ' Opening the details tab starts it clean for change tracking.
             Me.mblnDirty = clsData.Modified.No
-            ' The ten-dot text is treated the same as no filter. It is never stored, so a filter
-            ' kept from an earlier visit survives.
-            If Me.dgvSummary.lblFilter.Text = ".........." Then Exit Sub
             ' The filter text is kept here so it can be reapplied after the summary grid is
-            ' refilled on the way back.
+            ' refilled on the way back; the ten-dot text clears the one kept before.
             lFilter = Me.dgvSummary.lblFilter.Text
         End If
     End Sub

@@ -426,11 +426,7 @@ Public Class M_NTFS_ConversionSubTranx
         Else
             cboNTFSConversion.Focus()
             mblnDirty = clsData.Modified.No
-            If dgvSummary.lblFilter.Text = ".........." Then
-                Exit Sub
-            Else
-                lFilter = dgvSummary.lblFilter.Text
-            End If
+            lFilter = dgvSummary.lblFilter.Text
         End If
 
     End Sub

@@ -342,11 +342,7 @@ Public Class M_NTFS_MainCategory
         Else
             txtMainCategoryCode.Focus()
             mblnDirty = False
-            If dgvSummary.lblFilter.Text = ".........." Then
-                Exit Sub
-            Else
-                lFilter = dgvSummary.lblFilter.Text
-            End If
+            lFilter = dgvSummary.lblFilter.Text
         End If
     End Sub
 

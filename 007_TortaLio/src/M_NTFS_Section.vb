@@ -284,7 +284,6 @@ Public Class M_NTFS_Section
             txtMainCategoryCode.Focus()
             mblnDirty = Modified.No
 
-            If dgvSummary.lblFilter.Text = ".........." Then Exit Sub
             lFilter = dgvSummary.lblFilter.Text
         End If
 

@@ -460,10 +460,6 @@ Public Class M_NTFS_SubCategory
             txtSubCategoryCode.Focus()
             mblnDirty = FMergeBusiness.clsData.Modified.None
 
-            If dgvSummary.lblFilter.Text = ".........." Then
-                Exit Sub
-            End If
-
             ' The filter is recorded when moving to details, so coming back restores it.
             lFilter = dgvSummary.lblFilter.Text
         End If

@@ -705,10 +705,6 @@ Public Class Trx_NTFSV2_Journal_Entry
         Else
             cboGroup.Focus()
             mblnDirty = Modified.False
-            If dgvSummary.lblFilter.Text = ".........." Then
-                Exit Sub
-            End If
-
             lFilter = dgvSummary.lblFilter.Text
 
         End If

@@ -471,9 +471,6 @@ Public Class Trx_NTFSV2_SubGrp_Comment
         Else
             cboGroup.Focus()
             mblnDirty = clsData.Modified.UnSaved
-            If dgvSummary.lblFilter.Text = ".........." Then
-                Exit Sub
-            End If
             ' Entering the details tab records the current summary filter for reuse on return.
             lFilter = dgvSummary.lblFilter.Text
         End If

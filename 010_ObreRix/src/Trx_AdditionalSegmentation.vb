@@ -555,9 +555,6 @@ Public Class Trx_AdditionalSegmentation
         Else
             Me.cboInvestingCo.Focus()
             mblnDirty = Modified.No
-            If Me.dgvSummary.lblFilter.Text = ".........." Then
-                Exit Sub
-            End If
             Me.lFilter = Me.dgvSummary.lblFilter.Text
         End If
     End Sub

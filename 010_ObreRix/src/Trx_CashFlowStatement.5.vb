@@ -263,11 +263,7 @@ Partial Public Class Trx_CashFlowStatement
             cboPeriod.Focus()
             ' Leaving the first tab stores the summary filter text so it can be applied again when
             ' the user comes back.
-            If dgvSummary.lblFilter.Text <> ".........." Then
-                lFilter = dgvSummary.lblFilter.Text
-            Else
-                Exit Sub
-            End If
+            lFilter = dgvSummary.lblFilter.Text
         End If
 
     End Sub

@@ -554,8 +554,6 @@ Public Class Trx_CashFlow_Template
         Else
             Me.mblnDirty = Modified.No
             Me.txtCode.Focus()
-            ' The placeholder text is not stored, so an earlier real filter is kept.
-            If Me.dgvSummary.lblFilter.Text = ".........." Then Exit Sub
             lFilter = Me.dgvSummary.lblFilter.Text
         End If
     End Sub

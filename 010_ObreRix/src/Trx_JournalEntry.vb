@@ -355,7 +355,6 @@ Partial Public Class Trx_JournalEntry
         Else
             cboInvestingCo.Focus()
             mblnDirty = Modified.No
-            If dgvSummary.lblFilter.Text = ".........." Then Exit Sub
             ' The filter text is saved when leaving the summary tab so that it can be reapplied
             ' when the tab is opened again.
             lFilter = dgvSummary.lblFilter.Text

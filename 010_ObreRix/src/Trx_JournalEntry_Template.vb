@@ -571,7 +571,6 @@ Public Class Trx_JournalEntry_Template
         Else
             txtCode.Focus()
             mblnDirty = clsData.Modified.NoModified
-            If dgvSummary.lblFilter.Text = ".........." Then Exit Sub
             lFilter = dgvSummary.lblFilter.Text
         End If
 

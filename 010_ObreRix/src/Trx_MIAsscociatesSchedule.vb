@@ -930,13 +930,9 @@ Public Class Trx_MIAsscociatesSchedule
             mblnDirty = clsData.Modified.Unchange
             blnRecal = False
 
-            If dgvSummary.lblFilter.Text = ".........." Then
-                Exit Sub
-            Else
-                ' The current summary filter is kept so that it can be applied again when the user
-                ' returns to the summary.
-                lFilter = dgvSummary.lblFilter.Text
-            End If
+            ' The current summary filter is kept so that it can be applied again when the user
+            ' returns to the summary.
+            lFilter = dgvSummary.lblFilter.Text
         End If
 
     End Sub

@@ -443,10 +443,6 @@ Public Class Trx_Budget_JEntry_Template
         Else
             Me.txtCode.Focus()
             mblnDirty = Modified.No
-            If Me.dgvSummary.lblFilter.Text = ".........." Then
-                Exit Sub
-            End If
-
             lFilter = Me.dgvSummary.lblFilter.Text
         End If
     End Sub

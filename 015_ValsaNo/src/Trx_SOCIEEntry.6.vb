@@ -199,13 +199,9 @@ Partial Public Class Trx_SOCIEEntry
         Else
             mblnDirty = clsData.Modified.No
             cboPeriod.Focus()
-            If dgvSummary.lblFilter.Text = ".........." Then
-                Exit Sub
-            Else
-                ' The filter text is kept only when it is not the placeholder, so it can be
-                ' reapplied when the list tab is shown again.
-                lFilter = dgvSummary.lblFilter.Text
-            End If
+            ' The filter text is kept so it can be reapplied when the list tab is shown again;
+            ' the placeholder clears the one kept before.
+            lFilter = dgvSummary.lblFilter.Text
         End If
     End Sub
 #End Region

@@ -723,7 +723,6 @@ Public Class Trx_SOCIEEntry_Template
             txtCode.Focus()
             ' The filter text is remembered on leaving the summary so it can be reapplied on
             ' return.
-            If dgvSummary.lblFilter.Text = ".........." Then Exit Sub
             lFilter = dgvSummary.lblFilter.Text
         End If
     End Sub
