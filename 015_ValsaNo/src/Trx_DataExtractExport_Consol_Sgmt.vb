@@ -72,7 +72,10 @@ Public Class Trx_DataExtractExport_Consol_Sgmt
 
         ' Users whose group lacks view rights for DataExtractExpTrans have the form closed.
         blnAllowView = clsData.gf_ValidateAllowViewForm("DataExtractExpTrans", CStr(clsData.UserGroupId), False)
-        If Not (blnAllowView) Then Me.Close()
+        If Not (blnAllowView) Then
+            Me.Close()
+            Return
+        End If
 
         Call validateOpeningYear()
     End Sub
@@ -311,6 +314,8 @@ Public Class Trx_DataExtractExport_Consol_Sgmt
             SplashFrom.LoadingCircle1.Active = False
         Catch ex As Exception
             Cursor = Cursors.Default
+            ProgressBar.Value = 0
+            lblPercentage.Text = "0%"
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex)
         End Try

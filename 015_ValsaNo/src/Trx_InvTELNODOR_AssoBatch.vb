@@ -439,6 +439,7 @@ Public Class Trx_InvTELNODOR_AssoBatch
         Dim dblTotalDebit As Double
         Dim sGroupRemark As String
         Dim dblTotalCredit As Double
+        Dim blnTransOpen As Boolean
 
         Dim sAgrGroup As String, sGrpRemark As String, sGroupBy As String
         Dim sReportName As String, sFormName As String, sAssemblyName As String, sNameSpace As String
@@ -469,8 +470,8 @@ Public Class Trx_InvTELNODOR_AssoBatch
         Try
             ' Progress 0 marks a row as pending, and the loop below picks up only pending rows.
             ' Rows already handled in an earlier group carry a non-zero Progress and are skipped.
-            ' A group that fails before its first progress step leaves all its rows at 0, so its
-            ' later members come up again as group heads.
+            ' A group that fails before its first progress step gives all its rows Select error
+            ' text, so its later members are skipped too.
             With dgvDetails
                 For iRow = 0 To .Rows.Count - 1
                     .Rows(iRow).Cells("Status").Value = ""
@@ -511,6 +512,7 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                             ' except for the Progress and Status columns.
                                             .Rows(iIncomeRow).Cells("InvetingCoDesc").Selected = True
                                             sSalesNInsertRqt = ""
+                                            sIncomeSelected = ""
                                             sUPDNCI = ""
                                             sRatioNCI = "0,"
                                             blnSuccess = True
@@ -521,6 +523,7 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                             ' data retrieval succeeds. The balance check and the
                                             ' journal step both come after that commit.
                                             gf_BeginTrans()
+                                            blnTransOpen = True
 
                                             ' The row that opens a group collects itself and every
                                             ' later row that is selected, has GroupBy set, has the
@@ -612,6 +615,13 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                                     Next
 
                                                 End If
+                                                ' A failed group marks all its rows, so that its later rows
+                                                ' do not start a group of their own.
+                                                If Not blnSuccess Then
+                                                    For iIncomeRowIndex = 0 To sArrIncomeRowIndex.Length - 1
+                                                        .Rows(sArrIncomeRowIndex(iIncomeRowIndex)).Cells("Select").ErrorText = .Rows(iIncomeRow).Cells("Status").Value
+                                                    Next
+                                                End If
                                             Else
                                                 sIncomeSelected = iIncomeRow
                                                 sSalesNInsertRqt = .Rows(iIncomeRow).Cells("Fin_InvTELNODORSetupCode").Value
@@ -652,8 +662,8 @@ Public Class Trx_InvTELNODOR_AssoBatch
 
                                                     End If
                                                 End If
-                                                sGrpRemark = .Rows(iIncomeRow).Cells("Item").Value
-                                                sGroupRemark = .Rows(iIncomeRow).Cells("Remark").Value
+                                                sGrpRemark = IsDBStrNull(.Rows(iIncomeRow).Cells("Item").Value)
+                                                sGroupRemark = IsDBStrNull(.Rows(iIncomeRow).Cells("Remark").Value)
                                             End If
 
                                             If sUPDNCI.Length > 0 Then sUPDNCI = sUPDNCI.Remove(sUPDNCI.Length - 1)
@@ -708,6 +718,8 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                                     ' An empty or unbalanced result therefore stays
                                                     ' committed, and only the journal step is skipped.
                                                     gf_CommitTrans()
+                                                    blnTransOpen = False
+                                                    dblTotalDebit = 0 : dblTotalCredit = 0
                                                     TotalBalance(dblTotalDebit, dblTotalCredit)
                                                     ' All-zero totals only set a status. blnSuccess
                                                     ' stays True, so the journal step still runs if
@@ -775,6 +787,7 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                                                 ' every row in the group, and that status is then
                                                                 ' overwritten by the completing call below.
                                                                 sItemList = Inst.gf_LoadWizardResultBatch()
+                                                                Inst.Dispose()
 
                                                                 If sItemList <> "" Then StatusProgress(sIncomeSelected, sItemList)
 
@@ -788,10 +801,12 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                                     End If
                                                 Else
                                                     gf_CommitTrans()
+                                                    blnTransOpen = False
                                                 End If
 
                                             Else
                                                 gf_RollbackTrans()
+                                                blnTransOpen = False
                                             End If
 
                                             Activate()
@@ -824,6 +839,8 @@ Public Class Trx_InvTELNODOR_AssoBatch
             Me.Refresh()
 
         Finally
+            ' A group's transaction still open after an error is rolled back here.
+            If blnTransOpen Then gf_RollbackTrans()
             Me.Cursor = Cursors.Default
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
@@ -981,7 +998,8 @@ Public Class Trx_InvTELNODOR_AssoBatch
     Private Sub StatusProgress(ByRef sRow As String, ByRef sStatusMsg As String, Optional ByRef blnComplete As Boolean = False)
         Dim iSelectedReqRow() As String
         Dim iRow As Integer
-        iSelectedReqRow = sRow.Split(",")
+        ' A group's list still ends in a comma while its rows are being collected.
+        iSelectedReqRow = sRow.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
         Me.BringToFront()
         For iRow = 0 To iSelectedReqRow.Length - 1
             If sStatusMsg = "" Then

@@ -219,6 +219,7 @@ Public Class Trx_InvtranAsso_Batch
                             dgvDetails.ClearSelection()
 
                             blnLoadForm = False
+                            sBatchName = cboBatch.Text
 
                             ' chkShowAll.Checked = False above runs chkShowAll_CheckedChanged,
                             ' which marks the form modified. The dirty flag must therefore be set
@@ -463,6 +464,7 @@ Public Class Trx_InvtranAsso_Batch
         Me.Refresh()
 
         Dim thrProcessBar As Threading.Thread
+        Dim blnTransOpen As Boolean
         thrProcessBar = Nothing
         thrProcessBar = New Threading.Thread(AddressOf BackgroundProcessBar)
         Me.Cursor = Cursors.WaitCursor
@@ -528,9 +530,8 @@ Public Class Trx_InvtranAsso_Batch
                                                 ' One transaction per processing unit, which is
                                                 ' either a single row or a row plus every later
                                                 ' grouped row of the same investing company. It is
-                                                ' committed below or rolled back in one of the two
-                                                ' Else branches.
-                                                gf_BeginTrans()
+                                                ' committed or rolled back below.
+                                                gf_BeginTrans() : blnTransOpen = True
                                                 ' Grouped rows take Item and Remark from the batch
                                                 ' defaults, not from the row. Every later row that
                                                 ' is selected, pending, error-free, GroupBy and has
@@ -601,6 +602,13 @@ Public Class Trx_InvtranAsso_Batch
                                                             End If
                                                         Next
                                                     End If
+                                                    ' A failed group marks all its rows, so that its later rows
+                                                    ' do not start a group of their own.
+                                                    If Not blnIsError Then
+                                                        For iIndex = 0 To sBatchIndex.Length - 1
+                                                            .Rows(sBatchIndex(iIndex)).Cells("Select").ErrorText = .Rows(iRow).Cells("Status").Value
+                                                        Next
+                                                    End If
                                                 Else
                                                     ' The integer row number becomes a one-entry index
                                                     ' list, such as "2". Item and Remark for an
@@ -637,7 +645,7 @@ Public Class Trx_InvtranAsso_Batch
 
                                                     End If
 
-                                                    Item = .Rows(iRow).Cells("Item").Value : Remark = .Rows(iRow).Cells("Remark").Value
+                                                    Item = IsDBStrNull(.Rows(iRow).Cells("Item").Value) : Remark = IsDBStrNull(.Rows(iRow).Cells("Remark").Value)
                                                 End If
 
                                                 If InvTranNCICode.Length > 0 Then InvTranNCICode = InvTranNCICode.Remove(InvTranNCICode.Length - 1)
@@ -688,23 +696,26 @@ Public Class Trx_InvtranAsso_Batch
                                                     'Validate process
                                                     If blnIsError Then
                                                         StatusProgress(SelectBatchIndex, "")
-                                                        ' The commit comes before the balance check and
-                                                        ' before the journal form is loaded. An unbalanced
-                                                        ' result or a failure while creating the journal
-                                                        ' leaves this unit's aggregate codes, NCI values and
-                                                        ' batch processing committed.
-                                                        gf_CommitTrans()
+                                                        ' The commit comes after the balance check and
+                                                        ' before the journal form is loaded. A failure while
+                                                        ' creating the journal leaves this unit's aggregate
+                                                        ' codes, NCI values and batch processing committed.
 
                                                         'Retrieve Des Credit & Debit and then validate which account are equal occured that
                                                         'Forced to break while loop.
 
+                                                        dblCredit = 0 : dblDebit = 0
                                                         TotalBalance(dblCredit, dblDebit)
                                                         If dblCredit = 0 And dblDebit = 0 Then
+                                                            gf_CommitTrans() : blnTransOpen = False
                                                             StatusProgress(SelectBatchIndex, "No data to process")
                                                         Else
                                                             If IsDBNumberNull(dblCredit) <> IsDBNumberNull(dblDebit) Then
+                                                                gf_RollbackTrans() : blnTransOpen = False
                                                                 StatusProgress(SelectBatchIndex, resourcesError.GetString("TotalDebCreNotBalance")) : blnIsError = False
                                                                 Activate() : Application.DoEvents() : Me.BringToFront() : Activate()
+                                                            Else
+                                                                gf_CommitTrans() : blnTransOpen = False
                                                             End If
 
                                                             If blnIsError Then
@@ -769,6 +780,7 @@ Public Class Trx_InvtranAsso_Batch
                                                                         ' Call the custom initialize method (if there is one).
                                                                         Me.BringToFront()
                                                                         strStatus = CallByName(myIns, "gf_LoadWizardResultBatch", CallType.Method)
+                                                                        myIns.Dispose()
 
                                                                         If strStatus <> "" Then
                                                                             StatusProgress(SelectBatchIndex, strStatus, False)
@@ -782,10 +794,10 @@ Public Class Trx_InvtranAsso_Batch
                                                             End If
                                                         End If
                                                     Else
-                                                        gf_RollbackTrans()
+                                                        gf_RollbackTrans() : blnTransOpen = False
                                                     End If
                                                 Else
-                                                    gf_RollbackTrans()
+                                                    gf_RollbackTrans() : blnTransOpen = False
                                                 End If
 
                                                 Activate() : Application.DoEvents() : Me.BringToFront() : Activate()
@@ -814,6 +826,8 @@ Public Class Trx_InvtranAsso_Batch
             Me.BringToFront()
             Me.Refresh()
         Finally
+            ' A unit's transaction still open after an error is rolled back here.
+            If blnTransOpen Then gf_RollbackTrans()
             Me.Cursor = Cursors.Default
             Application.DoEvents()
             SplashFrom.LoadingCircle1.Active = False
@@ -946,7 +960,8 @@ Public Class Trx_InvtranAsso_Batch
     ''' yellow with Progress unchanged, so a failed row stays below 100.
     ''' </summary>
     Private Sub StatusProgress(ByRef sRow As String, ByRef sStatusMsg As String, Optional ByRef blnComplete As Boolean = False)
-        Dim item() As String = sRow.Split(",")
+        ' A group's list still ends in a comma while its rows are being collected.
+        Dim item() As String = sRow.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
         Me.BringToFront()
         For i As Integer = 0 To item.Length - 1
             If sStatusMsg = "" Then

@@ -26,7 +26,10 @@ Public Class Trx_RJE_Batch
         mblnDirty = FMergeBusiness.clsData.Modified.No
 
         ' The form is closed for user groups without view rights on "RJETranx".
-        If Not FMergeBusiness.clsData.gf_ValidateAllowViewForm("RJETranx", FMergeBusiness.clsData.UserGroupId, False) Then Me.Close()
+        If Not FMergeBusiness.clsData.gf_ValidateAllowViewForm("RJETranx", FMergeBusiness.clsData.UserGroupId, False) Then
+            Me.Close()
+            Exit Sub
+        End If
 
         validateOpeningYear()
     End Sub
@@ -301,6 +304,7 @@ Public Class Trx_RJE_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
@@ -324,6 +328,7 @@ Public Class Trx_RJE_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try

@@ -54,7 +54,7 @@ Partial Public Class Trx_SOCIEEntry
                 If e.ColumnIndex = 2 Then 'Amount
                     .Rows(e.RowIndex).Cells("Amount").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Rows(e.RowIndex).Cells("Amount").Value), False)
                 End If
-                If e.ColumnIndex = 3 Then 'IncludeBF
+                If e.ColumnIndex = 2 Or e.ColumnIndex = 3 Then 'Amount or IncludeBF
                     If .Rows(e.RowIndex).Cells("IncludeBF").Value = True Then
                         ' The brought-forward amount is the negated Amount, e.g. Amount 1,500.00
                         ' gives BFAmount -1,500.00. Clearing IncludeBF sets it back to 0.
@@ -266,6 +266,7 @@ Partial Public Class Trx_SOCIEEntry
                 End If
             End With
         Catch ex As Exception
+            bIsLoadForm = False
             Exit Try
         End Try
     End Sub
@@ -302,7 +303,7 @@ Partial Public Class Trx_SOCIEEntry
 
         sFinCode = CStr(dgvSummary.dgvData.CurrentRow.Cells("Fin_SOCIE_Code").Value)
 
-        Call RetrieveFormData()
+        If RetrieveFormData() = False Then Exit Sub
 
         ' Set only after the record is retrieved, marking that a loaded record is on screen.
         iDeleteDirty = 1
@@ -336,6 +337,7 @@ Partial Public Class Trx_SOCIEEntry
                 End If
             End With
         Catch ex As Exception
+            bIsLoadForm = False
             Exit Try
         End Try
     End Sub

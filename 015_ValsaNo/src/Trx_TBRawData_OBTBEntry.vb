@@ -96,6 +96,8 @@ Public Class Trx_TBRawData_OBTBEntry
             bIsLoadForm = False
 
         Catch ex As Exception
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -163,7 +165,7 @@ Public Class Trx_TBRawData_OBTBEntry
     End Sub
 
     Private Sub dgvMapping_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvMapping.CellClick
-        Dim frm As Trx_Common_COAReferenceList
+        Dim frm As Trx_Common_COAReferenceList = Nothing
 
         If e.RowIndex = -1 Then
             Exit Sub
@@ -215,9 +217,13 @@ Public Class Trx_TBRawData_OBTBEntry
                 End If
 
                 frm.Close()
+                frm.Dispose()
                 frm = Nothing
 
             Catch ex As Exception
+                bIsLoadForm = False
+                If frm IsNot Nothing Then frm.Dispose()
+                gclsError.gf_ErrorHandler(ex)
             End Try
         End If
 
@@ -320,7 +326,7 @@ Public Class Trx_TBRawData_OBTBEntry
     ''' rate in column 5, formatted with the integer format.
     ''' </summary>
     Private Sub ForexComputation(ByVal iRows As Integer)
-        ' Without an account in column 2 the row is not computed, and its rate is reset to 0.
+        ' Without an account in column 2 the row is not computed: its rate and amounts are set to 0.
         If IsDBStrNull(dgvTBForex.Rows(iRows).Cells(2).Value) > "" Then
 
             '------ validate first, based on CR/DR Amount-----------------'
@@ -342,6 +348,8 @@ Public Class Trx_TBRawData_OBTBEntry
             dgvTBForex.Rows(iRows).Cells(7).Value = Format(IsDBNumberNull(dgvTBForex.Rows(iRows).Cells(4).Value) * IsDBNumberNull(dgvTBForex.Rows(iRows).Cells(5).Value), pclsWProcessOBTB.FinmergeIntegerFormat)
         Else
             dgvTBForex.Rows(iRows).Cells(5).Value = 0
+            dgvTBForex.Rows(iRows).Cells(6).Value = 0
+            dgvTBForex.Rows(iRows).Cells(7).Value = 0
         End If
     End Sub
 
@@ -568,6 +576,8 @@ Public Class Trx_TBRawData_OBTBEntry
                 End If
             End With
         Catch ex As Exception
+            bIsLoadForm = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub

@@ -286,6 +286,7 @@ Public Class W_BatchOCI_AssociateForex
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             Exit Sub
         Finally
         End Try
@@ -309,6 +310,7 @@ Public Class W_BatchOCI_AssociateForex
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
             Exit Sub
         Finally
         End Try
@@ -492,6 +494,7 @@ Public Class W_BatchOCI_AssociateForex
 
                                     Me.BringToFront()
                                     strErr = rclsOthersComprehensiveIcome.gf_LoadWizardResultBatch
+                                    rclsOthersComprehensiveIcome.Dispose()
                                     If strErr <> "" Then
                                         'progress bar
                                         .Rows(iCount).Cells("Progress").Value = 0
