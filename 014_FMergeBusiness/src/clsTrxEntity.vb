@@ -346,7 +346,6 @@ Public Class clsTrxEntity
 
         Dim sSQLCmd As String
         Dim dsData As DataSet
-        Dim cellStyle As DataGridViewCell
 
         Try
             ' Fills the summary grid with every investment transaction of the current group,
@@ -392,12 +391,8 @@ Public Class clsTrxEntity
             End With
 
             'SET THE FORMAT OF NO OF SHARE PURCHASED
-            cellStyle = New DataGridViewTextBoxCell()
-            ' The share count column gets a new cell template and a default style carrying the
-            ' decimal format, so the rows already bound take it too. The cost columns use the
-            ' integer format instead.
-            cellStyle.Style.Format = FinmergeDecimalFormat
-            dgvSummary.dgvData.Columns("NoOfSharePurchased").CellTemplate = cellStyle
+            ' The share count column's default style carries the decimal format, so the rows
+            ' already bound take it too. The cost columns use the integer format instead.
             dgvSummary.dgvData.Columns("NoOfSharePurchased").DefaultCellStyle.Format = FinmergeDecimalFormat
 
             ' The entity lookup lists every entity of the current group and returns the

@@ -209,7 +209,6 @@ Public Class clsTrxEntityTotalShareIssued
             ' Declare variable
             Dim strSQL As String
             Dim dsData As DataSet
-            Dim dgvText As System.Windows.Forms.DataGridViewCell
 
             ' The date is sent as fixed text for display. The ORDER BY uses the real TrxDate
             ' column, so rows stay in date order rather than text order.
@@ -238,11 +237,8 @@ Public Class clsTrxEntityTotalShareIssued
             dgvSummary.dgvData.Columns("TotalShareIssued").Width = 150
             dgvSummary.dgvData.Columns("Date").Width = 90
 
-            ' The cell template and the column default style both carry the decimal format, so
-            ' every cell in the share column picks it up.
-            dgvText = New System.Windows.Forms.DataGridViewTextBoxCell
-            dgvText.Style.Format = FinmergeDecimalFormat
-            dgvSummary.dgvData.Columns("TotalShareIssued").CellTemplate = dgvText
+            ' The column default style carries the decimal format, so every cell in the share
+            ' column picks it up.
             dgvSummary.dgvData.Columns("TotalShareIssued").DefaultCellStyle.Format = FinmergeDecimalFormat
             dgvSummary.dgvData.Columns("TotalShareIssued").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 
