@@ -252,82 +252,77 @@ Public Class clsWProcessCOA
             prmTableName = New SqlParameter("@sTableName", SqlDbType.NVarChar, 200)
             gf_UpdateMapSegmentationNew = True
 
-            Try
-                prmGroup.Value = gCompanyCode
-                prmEntity.Value = cboEntity.Tag
-                prmTableName.Value = sTempDBTableName
-                dsUpdateSegment = clsConnection.gf_ExecuteStoredProcedureDataSet(True, CommandType.StoredProcedure, sSPName, prmGroup, prmEntity, prmTableName)
+            prmGroup.Value = gCompanyCode
+            prmEntity.Value = cboEntity.Tag
+            prmTableName.Value = sTempDBTableName
+            dsUpdateSegment = clsConnection.gf_ExecuteStoredProcedureDataSet(True, CommandType.StoredProcedure, sSPName, prmGroup, prmEntity, prmTableName)
 
-                With dsUpdateSegment
-                    If .Tables.Count > 0 Then
-                        With .Tables(0)
-                            If .Rows.Count > 0 Then
-                                rvwAlert = New Microsoft.Reporting.WinForms.ReportViewer
-                                gclsReport = New MelbeTor.clsReportView
+            With dsUpdateSegment
+                If .Tables.Count > 0 Then
+                    With .Tables(0)
+                        If .Rows.Count > 0 Then
+                            rvwAlert = New Microsoft.Reporting.WinForms.ReportViewer
+                            gclsReport = New MelbeTor.clsReportView
 
-                                sDatasetName = "DS_Temp_Rpt_QuanliyingSummary"
-                                sRDLCName = "COA_SegmentError.rdlc"
-                                sReportName = "COA"
-                                sCompanyName = cboEntity.Text
-                                sTitle = ""
+                            sDatasetName = "DS_Temp_Rpt_QuanliyingSummary"
+                            sRDLCName = "COA_SegmentError.rdlc"
+                            sReportName = "COA"
+                            sCompanyName = cboEntity.Text
+                            sTitle = ""
 
-                                rvwAlert = New Microsoft.Reporting.WinForms.ReportViewer
-                                gclsReport.gf_ExecuteExcel(True, rvwAlert, dsUpdateSegment, sReportName, sDatasetName, sRDLCName, sCompanyName, sTitle, strDirectory, cboEntity.Text & "_SegmentError")
+                            rvwAlert = New Microsoft.Reporting.WinForms.ReportViewer
+                            gclsReport.gf_ExecuteExcel(True, rvwAlert, dsUpdateSegment, sReportName, sDatasetName, sRDLCName, sCompanyName, sTitle, strDirectory, cboEntity.Text & "_SegmentError")
 
-                                Dim oExcel As New Microsoft.Office.Interop.Excel.Application
-                                Dim oExcel2 As New Microsoft.Office.Interop.Excel.Application
-                                Dim oBook As Microsoft.Office.Interop.Excel.Workbook
-                                Dim oBook2 As Microsoft.Office.Interop.Excel.Workbook
-                                Dim oSheet1 As New Microsoft.Office.Interop.Excel.Worksheet
-                                Dim oSheet2 As New Microsoft.Office.Interop.Excel.Worksheet
-                                Try
-                                    oBook = oExcel.Workbooks.Open(strDirectory & "\" & strFileName)
-                                    oBook.Sheets.Add(, oBook.Worksheets.Item(oBook.Worksheets.Count))
-                                    oSheet1 = oBook.Sheets("Sheet1")
-                                    oBook2 = oExcel2.Workbooks.Open(strDirectory & "\" & cboEntity.Text & "_SegmentError.xls")
-                                    oSheet2 = oBook2.Sheets("COA_SegmentError")
-                                    oSheet2.Range("A1", "E10000").Copy()
+                            Dim oExcel As New Microsoft.Office.Interop.Excel.Application
+                            Dim oExcel2 As New Microsoft.Office.Interop.Excel.Application
+                            Dim oBook As Microsoft.Office.Interop.Excel.Workbook
+                            Dim oBook2 As Microsoft.Office.Interop.Excel.Workbook
+                            Dim oSheet1 As New Microsoft.Office.Interop.Excel.Worksheet
+                            Dim oSheet2 As New Microsoft.Office.Interop.Excel.Worksheet
+                            Try
+                                oBook = oExcel.Workbooks.Open(strDirectory & "\" & strFileName)
+                                oBook.Sheets.Add(, oBook.Worksheets.Item(oBook.Worksheets.Count))
+                                oSheet1 = oBook.Sheets("Sheet1")
+                                oBook2 = oExcel2.Workbooks.Open(strDirectory & "\" & cboEntity.Text & "_SegmentError.xls")
+                                oSheet2 = oBook2.Sheets("COA_SegmentError")
+                                oSheet2.Range("A1", "E10000").Copy()
 
-                                    oSheet1.Paste()
-                                    oSheet1.Range("A1:E10000").WrapText = False
-                                    oExcel.ActiveWindow.DisplayGridlines = False
-                                    oSheet1.Name = "COA_SegmentError"
-                                    oExcel.DisplayAlerts = False
-                                    oExcel2.DisplayAlerts = False
+                                oSheet1.Paste()
+                                oSheet1.Range("A1:E10000").WrapText = False
+                                oExcel.ActiveWindow.DisplayGridlines = False
+                                oSheet1.Name = "COA_SegmentError"
+                                oExcel.DisplayAlerts = False
+                                oExcel2.DisplayAlerts = False
 
-                                    For i As Integer = 1 To 6
-                                        oSheet1.Columns(i).autofit()
-                                    Next
+                                For i As Integer = 1 To 6
+                                    oSheet1.Columns(i).autofit()
+                                Next
 
-                                    Dim strPath As String = oBook.Path
+                                Dim strPath As String = oBook.Path
 
-                                    If strPath.Contains("http") = False Then
-                                        oBook.SaveAs(strDirectory & "\" & strFileName, True)
-                                    Else
-                                        oBook.Save()
-                                    End If
-                                    clsExtended.gf_KillExcelProcess(oExcel, oBook)
-                                    clsExtended.gf_KillExcelProcess(oExcel2, oBook2)
+                                If strPath.Contains("http") = False Then
+                                    oBook.SaveAs(strDirectory & "\" & strFileName, True)
+                                Else
+                                    oBook.Save()
+                                End If
+                                clsExtended.gf_KillExcelProcess(oExcel, oBook)
+                                clsExtended.gf_KillExcelProcess(oExcel2, oBook2)
 
-                                    If System.IO.File.Exists(strDirectory & "\" & cboEntity.Text & "_SegmentError.xls") Then
-                                        System.IO.File.Delete(strDirectory & "\" & cboEntity.Text & "_SegmentError.xls")
-                                    End If
+                                If System.IO.File.Exists(strDirectory & "\" & cboEntity.Text & "_SegmentError.xls") Then
+                                    System.IO.File.Delete(strDirectory & "\" & cboEntity.Text & "_SegmentError.xls")
+                                End If
 
-                                    gf_UpdateMapSegmentationNew = False
-                                Catch ex As Exception
-                                    clsExtended.gf_KillExcelProcess(oExcel, oBook)
-                                    clsExtended.gf_KillExcelProcess(oExcel2, oBook2)
-                                    gf_UpdateMapSegmentationNew = False
-                                    gclsError.gf_ErrorHandler(ex)
-                                End Try
-                            End If
-                        End With
-                    End If
-                End With
-            Catch ex As Exception
-                gf_UpdateMapSegmentationNew = False
-                gclsError.gf_ErrorHandler(ex)
-            End Try
+                                gf_UpdateMapSegmentationNew = False
+                            Catch ex As Exception
+                                clsExtended.gf_KillExcelProcess(oExcel, oBook)
+                                clsExtended.gf_KillExcelProcess(oExcel2, oBook2)
+                                gf_UpdateMapSegmentationNew = False
+                                gclsError.gf_ErrorHandler(ex)
+                            End Try
+                        End If
+                    End With
+                End If
+            End With
         Catch ex As Exception
             gf_UpdateMapSegmentationNew = False
             gclsError.gf_ErrorHandler(ex)
