@@ -754,11 +754,8 @@ Public Class clsWProcessCOA
                     Else
                         oBook.Save()
                     End If
-
+                Finally
                     clsExtended.gf_KillExcelProcess(oExcel, oBook)
-                Catch ex As Exception
-                    clsExtended.gf_KillExcelProcess(oExcel, oBook)
-                    Throw
                 End Try
 
             End If
