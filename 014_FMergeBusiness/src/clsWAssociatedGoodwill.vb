@@ -296,22 +296,9 @@ Public Class clsWAssociatedGoodwill : Inherits clsWProcessAssociate
             ' round to 200 against 200.8, and a cost of 500 gives goodwill 299.2, rounded to
             ' 299. Debits are 499 and credits 500, so the goodwill debit becomes 300.
             If numDebit.Text - numCredit.Text <> 0 Then
-                Dim flag As Integer = 0
-                With dgResult
-                    For intRowCount As Integer = intGoodwillRow To .Rows.Count - 1
-                        ' The first row whose tag equals the chosen goodwill code is the one
-                        ' adjusted. The search starts at the goodwill row, so an associate
-                        ' account line posted to the same account, which comes earlier, is skipped.
-                        If clsExtended.IsDBNumberNothing(dgResult.Rows(intRowCount).Cells("Fin_COA_Code").Tag) <> 0 Then
-                            If dgResult.Rows(intRowCount).Cells("Fin_COA_Code").Tag = cboGoodwill.Text("Fin_COA_Code") Then
-                                flag = intRowCount
-                                Exit For
-                            End If
-                        End If
-                    Next
-                End With
-
-                With dgResult.Rows(flag)
+                ' The goodwill row added above is the one adjusted, not an associate account line
+                ' posted earlier to the same account.
+                With dgResult.Rows(intGoodwillRow)
                     ' On the debit side the difference is subtracted, and on the credit side
                     ' it is added. Either way the row's net moves by the difference and the
                     ' journal balances.
