@@ -117,22 +117,17 @@ Public Class Trx_Compare_DeleteCOA_Batch
                                         Dim stSubsidiaryCriteria As String = clsExtended.IsDBStrNull(.Rows(intRow).Cells("Entity").Value)
                                         Dim strVersionCriteria As String = clsExtended.IsDBStrNull(.Rows(intRow).Cells("Fin_CompareVer_Code").Value)
                                         Dim stVersion As String = clsExtended.IsDBStrNull(.Rows(intRow).Cells("Version").Value)
-                                        If pclsTrxCompareCOABatch.gf_DeleteRecord(strCriteria, strVersionCriteria) Then
-                                            If Not (clsExtended.gf_AuditTrialInsert(Me.Name, stVersion, "", "", "", "", "", "", stSubsidiaryCriteria, "", "", "", "", "", "Delete", True, "")) Then
-                                                clsConnection.gf_RollbackTrans()
-                                                blnInTrans = False
-                                                Continue For
-                                            End If
+                                        If pclsTrxCompareCOABatch.gf_DeleteRecord(strCriteria, strVersionCriteria) AndAlso _
+                                            clsExtended.gf_AuditTrialInsert(Me.Name, stVersion, "", "", "", "", "", "", stSubsidiaryCriteria, "", "", "", "", "", "Delete", True, "") Then
                                             ' The grid row is dropped only after both the delete
                                             ' and the audit entry succeed; a failed delete leaves
                                             ' the row visible and still ticked.
                                             .Rows.RemoveAt(intRow)
                                             clsConnection.gf_CommitTrans()
-                                            blnInTrans = False
                                         Else
                                             clsConnection.gf_RollbackTrans()
-                                            blnInTrans = False
                                         End If
+                                        blnInTrans = False
                                     End If
                                 Next
                             End If

@@ -171,28 +171,22 @@ Public Class Trx_Compare_DeleteExpected_Batch
                                         ' Each ticked row is deleted in its own transaction. A
                                         ' failure on one row does not undo rows already committed
                                         ' earlier in the loop.
-                                        If pclsTrxCompareExpectedBatch.gf_DeleteRecord(pTrx_Compare_Expected_Result_Detail_Code, pFin_CompareVer_Code, pFin_Period_Code) Then
-
-                                            ' The audit entry is written inside the same
-                                            ' transaction as the delete, before the commit. If it
-                                            ' fails, the row is rolled back like a failed delete.
-                                            If gf_AuditTrialInsert(Me.Name, pVersion, "", "", "", "", "", "", pEntity, "", "", pFiscalYear, pFiscalPeriod, "", "Delete", True, "") = False Then
-                                                gf_RollbackTrans()
-                                                pTransOpen = False
-                                                Continue For
-                                            End If
+                                        ' The audit entry is written inside the same
+                                        ' transaction as the delete, before the commit. If it
+                                        ' fails, the row is rolled back like a failed delete.
+                                        If pclsTrxCompareExpectedBatch.gf_DeleteRecord(pTrx_Compare_Expected_Result_Detail_Code, pFin_CompareVer_Code, pFin_Period_Code) AndAlso _
+                                            gf_AuditTrialInsert(Me.Name, pVersion, "", "", "", "", "", "", pEntity, "", "", pFiscalYear, pFiscalPeriod, "", "Delete", True, "") Then
                                             ' The row leaves the grid only after both the delete
                                             ' and the audit entry succeed. A failed delete is
                                             ' rolled back and leaves its row in place.
                                             .Rows.RemoveAt(pDGVCurrentRow)
                                             'Commit Trans
                                             gf_CommitTrans()
-                                            pTransOpen = False
                                         Else
                                             'RollBack Trans
                                             gf_RollbackTrans()
-                                            pTransOpen = False
                                         End If
+                                        pTransOpen = False
                                     End If
                                 Next
                             End If

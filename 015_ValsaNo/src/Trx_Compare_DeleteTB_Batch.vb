@@ -133,7 +133,6 @@ Public Class Trx_Compare_DeleteTB_Batch
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click
-        Dim blnValidation As Boolean
         Dim a As Integer
         Dim strEntity As String
         Dim strEntityCode As String
@@ -193,9 +192,8 @@ Public Class Trx_Compare_DeleteTB_Batch
                                     ' The delete is keyed by entity code, comparison version code
                                     ' and period code. The other values read above only feed the
                                     ' audit entry.
-                                    If pclsTrxCompareTBBatch.gf_DeleteRecord(strEntityCode, strCompareVersionCode, strPeriodCode) Then
-                                        'Audit Trail Delete
-                                        blnValidation = clsExtended.gf_AuditTrialInsert(Me.Name _
+                                    If pclsTrxCompareTBBatch.gf_DeleteRecord(strEntityCode, strCompareVersionCode, strPeriodCode) AndAlso _
+                                        clsExtended.gf_AuditTrialInsert(Me.Name _
                                         , strCompareVersion _
                                         , "" _
                                         , "" _
@@ -212,23 +210,16 @@ Public Class Trx_Compare_DeleteTB_Batch
                                         , "Delete" _
                                         , True _
                                         , "" _
-                                        )
-                                        If Not blnValidation Then
-                                            clsConnection.gf_RollbackTrans()
-                                            blnTransOpen = False
-                                            Continue For
-                                        End If
-
+                                        ) Then
                                         ' The grid row is removed only after the delete and the
                                         ' audit insert both succeed, so a rolled-back row stays
                                         ' visible and ticked.
                                         .Rows.RemoveAt(a)
                                         clsConnection.gf_CommitTrans()
-                                        blnTransOpen = False
                                     Else
                                         clsConnection.gf_RollbackTrans()
-                                        blnTransOpen = False
                                     End If
+                                    blnTransOpen = False
                                 End If
                             Next
 
