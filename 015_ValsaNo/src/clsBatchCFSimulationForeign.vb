@@ -1083,135 +1083,130 @@ ExitFunc:
             End With
 
             'Loops Through the sHeetS
-            Try
-                For Each Sheet As Microsoft.Office.Interop.Excel.Worksheet In ObjWb.Worksheets
-                    ' ActiveWindow settings and the C6 selection act only on the active sheet, so
-                    ' each sheet is activated before they are set.
-                    Sheet.Activate()
-                    objExcel.ActiveWindow.DisplayGridlines = True
+            For Each Sheet As Microsoft.Office.Interop.Excel.Worksheet In ObjWb.Worksheets
+                ' ActiveWindow settings and the C6 selection act only on the active sheet, so
+                ' each sheet is activated before they are set.
+                Sheet.Activate()
+                objExcel.ActiveWindow.DisplayGridlines = True
 
-                    ' Only sheets not renamed above are treated as supporting schedules. These
-                    ' names must match the .Name values given to the five fixed sheets, or those
-                    ' sheets would be reformatted and renamed a second time.
-                    If Sheet.Name <> "CFSimulationForeignSubsi" And Sheet.Name <> "Summary" And _
-                       Sheet.Name <> "MissingCF" And Sheet.Name <> "CFSourceDataError" And _
-                       Sheet.Name <> "NonCashError" Then
+                ' Only sheets not renamed above are treated as supporting schedules. These
+                ' names must match the .Name values given to the five fixed sheets, or those
+                ' sheets would be reformatted and renamed a second time.
+                If Sheet.Name <> "CFSimulationForeignSubsi" And Sheet.Name <> "Summary" And _
+                   Sheet.Name <> "MissingCF" And Sheet.Name <> "CFSourceDataError" And _
+                   Sheet.Name <> "NonCashError" Then
 
-                        With Sheet
+                    With Sheet
 
-                            'Remove merged cells
-                            .Range("A1", "C5000").UnMerge()
+                        'Remove merged cells
+                        .Range("A1", "C5000").UnMerge()
 
-                            ' Column A is deleted below, so the first three texts are copied one
-                            ' column to the right first. After the row and column deletes they sit
-                            ' at the top of the new column A.
-                            .Cells(1, 2) = .Cells(1, 1)
-                            .Cells(2, 2) = .Cells(2, 1)
-                            .Cells(3, 2) = .Cells(3, 1)
+                        ' Column A is deleted below, so the first three texts are copied one
+                        ' column to the right first. After the row and column deletes they sit
+                        ' at the top of the new column A.
+                        .Cells(1, 2) = .Cells(1, 1)
+                        .Cells(2, 2) = .Cells(2, 1)
+                        .Cells(3, 2) = .Cells(3, 1)
 
-                            .Range("A1").EntireRow.WrapText = False
-                            .Range("A2").EntireRow.WrapText = False
-                            .Range("A3").EntireRow.WrapText = False
+                        .Range("A1").EntireRow.WrapText = False
+                        .Range("A2").EntireRow.WrapText = False
+                        .Range("A3").EntireRow.WrapText = False
 
-                            'Re-arrange the row header
-                            .Range("A1", "A1").EntireRow.Delete()
-                            .Columns(1).delete()
+                        'Re-arrange the row header
+                        .Range("A1", "A1").EntireRow.Delete()
+                        .Columns(1).delete()
 
 
-                            'Retrieve ceil value
-                            objRange = .Range("A1", "A2000")
+                        'Retrieve ceil value
+                        objRange = .Range("A1", "A2000")
 
-                            ' By now the first row and column A are gone, so A1 holds the text
-                            ' that was in the second row. It becomes both the sheet name and the
-                            ' SubCategoryCode looked up in the variance table below.
-                            sSheetName = objRange.Cells(1).text
+                        ' By now the first row and column A are gone, so A1 holds the text
+                        ' that was in the second row. It becomes both the sheet name and the
+                        ' SubCategoryCode looked up in the variance table below.
+                        sSheetName = objRange.Cells(1).text
 
-                            'Replace any characters that are not allowed in a sheet name
-                            clsExtended.gs_ReplaceExcelWorksSheetNameNotAllowSpecialChar(sSheetName)
+                        'Replace any characters that are not allowed in a sheet name
+                        clsExtended.gs_ReplaceExcelWorksSheetNameNotAllowSpecialChar(sSheetName)
 
-                            'Rename the sheet
-                            .Name = sSheetName
+                        'Rename the sheet
+                        .Name = sSheetName
 
-                            'Show the gridline
-                            objExcel.ActiveWindow.DisplayGridlines = True
+                        'Show the gridline
+                        objExcel.ActiveWindow.DisplayGridlines = True
 
-                            '(Sheet Title)'Header'
-                            .Range("A1", "A1").EntireRow.Delete()
+                        '(Sheet Title)'Header'
+                        .Range("A1", "A1").EntireRow.Delete()
 
-                            ' objRange is read again after the row delete, so Cells(1) now gives
-                            ' the text from the original third row, which is kept as the sheet
-                            ' title.
-                            sSheetTitle = objRange.Cells(1).text
+                        ' objRange is read again after the row delete, so Cells(1) now gives
+                        ' the text from the original third row, which is kept as the sheet
+                        ' title.
+                        sSheetTitle = objRange.Cells(1).text
 
-                            .Range("A1", "A1").EntireRow.Delete()
+                        .Range("A1", "A1").EntireRow.Delete()
 
-                            ' Three heading rows are inserted at A1, and each one pushes the
-                            ' previous one down. The final order from the top is schedule title,
-                            ' sheet title, then period date.
-                            .Range("A1").EntireRow.Insert()
+                        ' Three heading rows are inserted at A1, and each one pushes the
+                        ' previous one down. The final order from the top is schedule title,
+                        ' sheet title, then period date.
+                        .Range("A1").EntireRow.Insert()
 
-                            .Range("A1").EntireRow.WrapText = False
+                        .Range("A1").EntireRow.WrapText = False
 
-                            .Cells(1, 1) = resourcesError.GetString("BSReportTitle") & " " & Format(CDate(pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")), "dd MMMM yyyy")
+                        .Cells(1, 1) = resourcesError.GetString("BSReportTitle") & " " & Format(CDate(pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")), "dd MMMM yyyy")
 
-                            .Cells(1, 1).Font.Bold = True
+                        .Cells(1, 1).Font.Bold = True
 
-                            .Range("A1").EntireRow.Insert()
-                            .Range("A1").EntireRow.WrapText = False
-                            .Cells(1, 1) = sSheetTitle
-                            .Cells(1, 1).Font.Bold = True
+                        .Range("A1").EntireRow.Insert()
+                        .Range("A1").EntireRow.WrapText = False
+                        .Cells(1, 1) = sSheetTitle
+                        .Cells(1, 1).Font.Bold = True
 
-                            .Range("A1").EntireRow.Insert()
-                            .Range("A1").EntireRow.WrapText = False
-                            .Cells(1, 1) = "CF Simulation Foreign Subsi Sub Category Supporting Schedule"
+                        .Range("A1").EntireRow.Insert()
+                        .Range("A1").EntireRow.WrapText = False
+                        .Cells(1, 1) = "CF Simulation Foreign Subsi Sub Category Supporting Schedule"
 
-                            .Cells(1, 1).Font.Bold = True
+                        .Cells(1, 1).Font.Bold = True
 
-                            ' Selecting C6 on the active sheet makes FreezePanes keep the five top
-                            ' rows and columns A and B in view.
-                            .Range("C6").Select()
-                            objExcel.ActiveWindow.FreezePanes = True
+                        ' Selecting C6 on the active sheet makes FreezePanes keep the five top
+                        ' rows and columns A and B in view.
+                        .Range("C6").Select()
+                        objExcel.ActiveWindow.FreezePanes = True
 
-                            'To set color for changed file
+                        'To set color for changed file
 
-                            Dim dvtSuppSchBg As New DataTable
+                        Dim dvtSuppSchBg As New DataTable
 
-                            With lDataSet
-                                If .Tables.Count > 0 Then
-                                    ' The table is found by the name assigned in gf_ProcessData,
-                                    ' so lDataSet must come from that function.
-                                    dvtSuppSchBg = .Tables(.Tables.IndexOf("dtExportCFSimulationSSVariance"))
-                                End If
-                            End With
-
-                            Dim strSubCategoryCode As String = sSheetName
-                            Dim DRows() As Data.DataRow
-
-                            'Replace any ' character with double '' in sql script
-
-                            DRows = dvtSuppSchBg.Select("SubCategoryCode = '" & strSubCategoryCode.Replace("'", "''") & "'")
-
-                            ' A schedule with no row in the variance table keeps its default tab
-                            ' and stays visible. With a matching row, a non-zero TranxAmount
-                            ' colours the tab. A zero amount hides the sheet only when
-                            ' chkHideVariance is checked.
-                            If DRows.Length > 0 Then
-
-                                If IsDBNumberNull(DRows(0)("TranxAmount")) <> 0 Then
-                                    .Tab.ColorIndex = 3
-                                Else
-                                    If chkHideVariance.Checked Then
-                                        .Visible = Microsoft.Office.Interop.Excel.XlSheetVisibility.xlSheetHidden
-                                    End If
-                                End If
+                        With lDataSet
+                            If .Tables.Count > 0 Then
+                                ' The table is found by the name assigned in gf_ProcessData,
+                                ' so lDataSet must come from that function.
+                                dvtSuppSchBg = .Tables(.Tables.IndexOf("dtExportCFSimulationSSVariance"))
                             End If
                         End With
-                    End If
-                Next
-            Catch ex As Exception
-                ' The outer handler reports the error and closes Excel.
-                Throw
-            End Try
+
+                        Dim strSubCategoryCode As String = sSheetName
+                        Dim DRows() As Data.DataRow
+
+                        'Replace any ' character with double '' in sql script
+
+                        DRows = dvtSuppSchBg.Select("SubCategoryCode = '" & strSubCategoryCode.Replace("'", "''") & "'")
+
+                        ' A schedule with no row in the variance table keeps its default tab
+                        ' and stays visible. With a matching row, a non-zero TranxAmount
+                        ' colours the tab. A zero amount hides the sheet only when
+                        ' chkHideVariance is checked.
+                        If DRows.Length > 0 Then
+
+                            If IsDBNumberNull(DRows(0)("TranxAmount")) <> 0 Then
+                                .Tab.ColorIndex = 3
+                            Else
+                                If chkHideVariance.Checked Then
+                                    .Visible = Microsoft.Office.Interop.Excel.XlSheetVisibility.xlSheetHidden
+                                End If
+                            End If
+                        End If
+                    End With
+                End If
+            Next
 
             'Select the sheet and freeze the pane
             ObjWsMain.Select()

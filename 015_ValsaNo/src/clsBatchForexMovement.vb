@@ -1008,33 +1008,28 @@ Public Class clsBatchForexMovement
             End If
 
 
-            Try
-                Dim strSheetName As String
-                ' This loop reuses xlsSheet, so after it the variable points at no particular
-                ' sheet. Every later step fetches its sheet again by name.
-                For Each xlsSheet In xlsWB.Worksheets
-                    xlsSheet.Activate()
-                    xlsApp.ActiveWindow.DisplayGridlines = True
-                    If blnIsGroup = True Then
-                        ' In group mode every sheet other than the summary and exclusion sheets is
-                        ' a per-entity detail sheet. Its first row is deleted and the new A1 text
-                        ' becomes the sheet name. The name must be read before column A is
-                        ' deleted, or it would come from the wrong column.
-                        If xlsSheet.Name <> "Summary-" & sPeriod And xlsSheet.Name <> wsExclude & "-" & sPeriod Then
-                            xlsSheet.Range("A1", "A1").EntireRow.Delete()
-                            xlsRange = xlsSheet.Range("A1", "A2000")
-                            strSheetName = xlsRange.Cells(1).text & "-" & sPeriod
-                            FMergeBusiness.clsExtended.gs_ReplaceExcelWorksSheetNameNotAllowSpecialChar(strSheetName)
-                            xlsSheet.Name = strSheetName
-                            xlsApp.ActiveWindow.DisplayGridlines = True
-                            xlsSheet.Columns(1).delete()
-                        End If
+            Dim strSheetName As String
+            ' This loop reuses xlsSheet, so after it the variable points at no particular
+            ' sheet. Every later step fetches its sheet again by name.
+            For Each xlsSheet In xlsWB.Worksheets
+                xlsSheet.Activate()
+                xlsApp.ActiveWindow.DisplayGridlines = True
+                If blnIsGroup = True Then
+                    ' In group mode every sheet other than the summary and exclusion sheets is
+                    ' a per-entity detail sheet. Its first row is deleted and the new A1 text
+                    ' becomes the sheet name. The name must be read before column A is
+                    ' deleted, or it would come from the wrong column.
+                    If xlsSheet.Name <> "Summary-" & sPeriod And xlsSheet.Name <> wsExclude & "-" & sPeriod Then
+                        xlsSheet.Range("A1", "A1").EntireRow.Delete()
+                        xlsRange = xlsSheet.Range("A1", "A2000")
+                        strSheetName = xlsRange.Cells(1).text & "-" & sPeriod
+                        FMergeBusiness.clsExtended.gs_ReplaceExcelWorksSheetNameNotAllowSpecialChar(strSheetName)
+                        xlsSheet.Name = strSheetName
+                        xlsApp.ActiveWindow.DisplayGridlines = True
+                        xlsSheet.Columns(1).delete()
                     End If
-                Next
-            Catch ex As Exception
-                ' The outer handler reports the error and closes Excel.
-                Throw
-            End Try
+                End If
+            Next
 
             Dim dtExport As New DataTable
             With lDataSet

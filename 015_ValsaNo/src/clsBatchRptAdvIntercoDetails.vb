@@ -531,40 +531,35 @@ Public Class clsBatchRptAdvIntercoDetails
                     ' must match what the export wrote.
                     appWorkbook = objExcel.Workbooks.Open(sLocation & "\" & sSheetname & ".xls")
                     objExcel.Visible = False
-                    Try
-                        For Each appWorksheet In appWorkbook.Worksheets
-                            appWorksheet.Activate()
-                            objExcel.ActiveWindow.DisplayGridlines = True
-                            ' Each sheet gets heading rows above the exported content: transaction
-                            ' type in row 1, book entity in row 2 and report title in row 4. The
-                            ' export's first row stays in row 3 between them. The cell positions
-                            ' below depend on this exact order of inserts.
-                            appWorksheet.Range("A1").EntireRow.Insert()
-                            appWorksheet.Range("A1").EntireRow.WrapText = False
-                            appWorksheet.Cells(1, 1) = "Transaction - " & oTransactionTypeText
-                            appWorksheet.Cells(1, 1).Font.Bold = True
-                            appWorksheet.Cells(1, 1).Font.Size = 8
-                            appWorksheet.Range("A2").EntireRow.Insert()
-                            appWorksheet.Range("A2").EntireRow.WrapText = False
-                            appWorksheet.Cells(2, 1) = "In the book of entity - " & cboEntity.Text("Description")
-                            appWorksheet.Cells(2, 1).Font.Bold = True
-                            appWorksheet.Cells(2, 1).Font.Size = 8
-                            appWorksheet.Range("A3").EntireRow.WrapText = False
-                            appWorksheet.Range("A4").EntireRow.Insert()
-                            appWorksheet.Range("A4").EntireRow.WrapText = False
-                            appWorksheet.Cells(4, 1) = sTitle
-                            appWorksheet.Cells(4, 1).Font.Bold = True
-                            appWorksheet.Cells(4, 1).Font.Size = 8
-                            ' The heading inserts shift the export down. The export's first row
-                            ' ends up in row 3 and its second row in row 5. That second row's text
-                            ' becomes the sheet name, and the row is then removed.
-                            appWorksheet.Name = appWorksheet.Cells(5, 1).text
-                            appWorksheet.Range("A5").EntireRow.Delete()
-                        Next
-                    Catch ex As Exception
-                        ' The outer handler reports the error and closes Excel.
-                        Throw
-                    End Try
+                    For Each appWorksheet In appWorkbook.Worksheets
+                        appWorksheet.Activate()
+                        objExcel.ActiveWindow.DisplayGridlines = True
+                        ' Each sheet gets heading rows above the exported content: transaction
+                        ' type in row 1, book entity in row 2 and report title in row 4. The
+                        ' export's first row stays in row 3 between them. The cell positions
+                        ' below depend on this exact order of inserts.
+                        appWorksheet.Range("A1").EntireRow.Insert()
+                        appWorksheet.Range("A1").EntireRow.WrapText = False
+                        appWorksheet.Cells(1, 1) = "Transaction - " & oTransactionTypeText
+                        appWorksheet.Cells(1, 1).Font.Bold = True
+                        appWorksheet.Cells(1, 1).Font.Size = 8
+                        appWorksheet.Range("A2").EntireRow.Insert()
+                        appWorksheet.Range("A2").EntireRow.WrapText = False
+                        appWorksheet.Cells(2, 1) = "In the book of entity - " & cboEntity.Text("Description")
+                        appWorksheet.Cells(2, 1).Font.Bold = True
+                        appWorksheet.Cells(2, 1).Font.Size = 8
+                        appWorksheet.Range("A3").EntireRow.WrapText = False
+                        appWorksheet.Range("A4").EntireRow.Insert()
+                        appWorksheet.Range("A4").EntireRow.WrapText = False
+                        appWorksheet.Cells(4, 1) = sTitle
+                        appWorksheet.Cells(4, 1).Font.Bold = True
+                        appWorksheet.Cells(4, 1).Font.Size = 8
+                        ' The heading inserts shift the export down. The export's first row
+                        ' ends up in row 3 and its second row in row 5. That second row's text
+                        ' becomes the sheet name, and the row is then removed.
+                        appWorksheet.Name = appWorksheet.Cells(5, 1).text
+                        appWorksheet.Range("A5").EntireRow.Delete()
+                    Next
 
                     ' Sheet 1 is selected again, since the loop left the last sheet active.
                     appWorksheet = appWorkbook.Sheets(1)
