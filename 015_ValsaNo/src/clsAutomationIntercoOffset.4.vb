@@ -170,48 +170,42 @@ Partial Public Class clsAutomationIntercoOffset
     Private Function gf_RetrievePreviousYTD(ByRef sEntityCode As String, ByRef sIsReference As String, ByRef sFin_Period_Code As String _
                                          , ByRef sFinCOACode As String, ByRef sDealingEntityCode As String, ByRef sDealIsReference As String _
                                          , ByRef sSubGroupCode As String) As Decimal
-        Try
-            gf_RetrievePreviousYTD = 0
-            Dim sSQL As String = ""
+        gf_RetrievePreviousYTD = 0
+        Dim sSQL As String = ""
 
-            Dim dsDataSet As DataSet = New DataSet
-            ' "Earlier" means a period code that sorts lower as a string, so period codes must
-            ' sort in date order. If the chosen period is not found in M_Period, the year code
-            ' falls back to 0. With no matching rows the SUM yields 0.
-            sSQL = "" _
-                  & "SELECT ISNULL(SUM(ISNULL(B.OffSetAmt,0)),0) AS OffSetAmt FROM Trx_Interco_OffSet_Main A WITH (NOLOCK) " _
-                  & "INNER JOIN Trx_Interco_OffSet_Detail B WITH (NOLOCK) " _
-                  & "ON      A.Fin_Interco_Offset_Code = B.Fin_Interco_Offset_Code " _
-                  & "     INNER JOIN M_Period C WITH (NOLOCK) ON A.Fin_Period_Code = C.Fin_Period_Code " _
-                  & "WHERE A.GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND EntityCode = '" & Replace(sEntityCode, "'", "''") & "' AND " _
-                  & "      IsReference = '" & IIf(sIsReference = "No", "0", "1") & "' AND A.Fin_Period_Code < '" & Replace(sFin_Period_Code, "'", "''") & "' AND " _
-                  & "      Fin_Year_Code = ISNULL((SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK) " _
-                  & "                              WHERE Fin_Period_Code = '" & Replace(sFin_Period_Code, "'", "''") & "'),0) AND ISNULL(ManualRate,0) = 0 AND " _
-                  & "      Fin_COA_Code = '" & Replace(sFinCOACode, "'", "''") & "' AND Fin_Dealing_Entity_Code = '" & Replace(sDealingEntityCode, "'", "''") & "' AND " _
-                  & "      DealIsReference = '" & IIf(sDealIsReference = "No", "0", "1") & "'"
+        Dim dsDataSet As DataSet = New DataSet
+        ' "Earlier" means a period code that sorts lower as a string, so period codes must
+        ' sort in date order. If the chosen period is not found in M_Period, the year code
+        ' falls back to 0. With no matching rows the SUM yields 0.
+        sSQL = "" _
+              & "SELECT ISNULL(SUM(ISNULL(B.OffSetAmt,0)),0) AS OffSetAmt FROM Trx_Interco_OffSet_Main A WITH (NOLOCK) " _
+              & "INNER JOIN Trx_Interco_OffSet_Detail B WITH (NOLOCK) " _
+              & "ON      A.Fin_Interco_Offset_Code = B.Fin_Interco_Offset_Code " _
+              & "     INNER JOIN M_Period C WITH (NOLOCK) ON A.Fin_Period_Code = C.Fin_Period_Code " _
+              & "WHERE A.GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND EntityCode = '" & Replace(sEntityCode, "'", "''") & "' AND " _
+              & "      IsReference = '" & IIf(sIsReference = "No", "0", "1") & "' AND A.Fin_Period_Code < '" & Replace(sFin_Period_Code, "'", "''") & "' AND " _
+              & "      Fin_Year_Code = ISNULL((SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK) " _
+              & "                              WHERE Fin_Period_Code = '" & Replace(sFin_Period_Code, "'", "''") & "'),0) AND ISNULL(ManualRate,0) = 0 AND " _
+              & "      Fin_COA_Code = '" & Replace(sFinCOACode, "'", "''") & "' AND Fin_Dealing_Entity_Code = '" & Replace(sDealingEntityCode, "'", "''") & "' AND " _
+              & "      DealIsReference = '" & IIf(sDealIsReference = "No", "0", "1") & "'"
 
-            ' An empty SubGroupCode adds no filter, so prior amounts from every subgroup of the
-            ' entity are summed.
-            If sSubGroupCode <> "" Then
-                sSQL = sSQL & " AND SubGroupCode = '" & Replace(sSubGroupCode, "'", "''") & "'"
-            End If
+        ' An empty SubGroupCode adds no filter, so prior amounts from every subgroup of the
+        ' entity are summed.
+        If sSubGroupCode <> "" Then
+            sSQL = sSQL & " AND SubGroupCode = '" & Replace(sSubGroupCode, "'", "''") & "'"
+        End If
 
-            dsDataSet = clsConnection.gf_ExecuteDataset(sSQL)
-            With dsDataSet
-                If .Tables.Count > 0 Then
-                    Dim pdtblData As DataTable = .Tables(0)
-                    If pdtblData.Rows.Count > 0 Then
-                        gf_RetrievePreviousYTD = CDec(pdtblData.Rows(0)(0))
-                    End If
-                    pdtblData = Nothing
+        dsDataSet = clsConnection.gf_ExecuteDataset(sSQL)
+        With dsDataSet
+            If .Tables.Count > 0 Then
+                Dim pdtblData As DataTable = .Tables(0)
+                If pdtblData.Rows.Count > 0 Then
+                    gf_RetrievePreviousYTD = CDec(pdtblData.Rows(0)(0))
                 End If
-            End With
-            dsDataSet = Nothing
-
-        Catch ex As Exception
-            ' The error is passed to the caller, which logs it and reports failure.
-            Throw
-        End Try
+                pdtblData = Nothing
+            End If
+        End With
+        dsDataSet = Nothing
 
     End Function
 

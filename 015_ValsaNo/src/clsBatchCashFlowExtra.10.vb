@@ -221,59 +221,55 @@ Partial Public Class clsBatchCashFlowExtra
     ''' Sums the movements stored for earlier periods of the same financial year as
     ''' sFin_Period_Code. Period codes are compared as text, so they only order correctly when they
     ''' have equal width. When the period is not found in M_Period, the year compares against 0.
+    ''' A failed lookup is passed on to the caller, which then returns False instead of storing the
+    ''' full YTD amount as the movement.
     ''' </summary>
     Private Function gf_RetrieveCFMovPreviousYTD(ByRef blnGrp As Boolean, ByRef sEntityCode As String, ByRef sFin_Period_Code As String, _
                                                  ByRef sFin_SubCategoryCode As String, ByRef sFin_TransactionHeaderCode As String) As Decimal
-        Try
-            gf_RetrieveCFMovPreviousYTD = 0
-            Dim sSQL As String = ""
-            Dim dsData As DataSet = New DataSet
+        gf_RetrieveCFMovPreviousYTD = 0
+        Dim sSQL As String = ""
+        Dim dsData As DataSet = New DataSet
 
-            ' The group query takes every stored row. The entity query skips manual-rate rows so
-            ' that it matches the non-manual rows it is subtracted from.
-            If blnGrp = True Then
-                sSQL = "SELECT ISNULL(SUM(ISNULL(B.Amount,0)),0) AS Amount FROM Trx_CashFlow_Extra_Import_Main A WITH (NOLOCK) " & _
-                       "INNER JOIN Trx_CashFlow_Extra_Import_Mv_Group B WITH (NOLOCK) ON " & _
-                       "     A.Fin_CashFlow_Extra_Import_Code = B.Fin_CashFlow_Extra_Import_Code " & _
-                       "     INNER JOIN M_Period C WITH (NOLOCK) ON A.Fin_Period_Code = C.Fin_Period_Code " & _
-                       "WHERE A.GroupCode = '" & clsData.GroupId & "' AND EntityCode = '" & Replace(sEntityCode, "'", "''") & "' AND " & _
-                       "      A.Fin_Period_Code < '" & Replace(sFin_Period_Code, "'", "''") & "' AND " & _
-                       "      Fin_Year_Code = ISNULL((SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK) " & _
-                       "                              WHERE Fin_Period_Code = '" & Replace(sFin_Period_Code, "'", "''") & "'),0) AND " & _
-                       "      Fin_SubCategoryCode = '" & Replace(sFin_SubCategoryCode, "'", "''") & "' AND " & _
-                       "Fin_TransactionHeaderCode = '" & Replace(sFin_TransactionHeaderCode, "'", "''") & "'"
-            Else
-                sSQL = "SELECT ISNULL(SUM(ISNULL(B.Amount,0)),0) AS Amount FROM Trx_CashFlow_Extra_Import_Main A WITH (NOLOCK) " & _
-                       "INNER JOIN Trx_CashFlow_Extra_Import_Mv_Entity B WITH (NOLOCK) ON " & _
-                       "     A.Fin_CashFlow_Extra_Import_Code = B.Fin_CashFlow_Extra_Import_Code " & _
-                       "     INNER JOIN M_Period C WITH (NOLOCK) ON A.Fin_Period_Code = C.Fin_Period_Code " & _
-                       "WHERE A.GroupCode = '" & clsData.GroupId & "' AND EntityCode = '" & Replace(sEntityCode, "'", "''") & "' AND " & _
-                       "      A.Fin_Period_Code < '" & Replace(sFin_Period_Code, "'", "''") & "' AND " & _
-                       "      Fin_Year_Code = ISNULL((SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK) " & _
-                       "                              WHERE Fin_Period_Code = '" & Replace(sFin_Period_Code, "'", "''") & "'),0) AND " & _
-                       "      ISNULL(ManualRate,0) = 0 AND ISNULL(ManualEquityRate,0) = 0 AND " & _
-                       "      Fin_SubCategoryCode = '" & Replace(sFin_SubCategoryCode, "'", "''") & "' AND " & _
-                       "Fin_TransactionHeaderCode = '" & Replace(sFin_TransactionHeaderCode, "'", "''") & "'"
+        ' The group query takes every stored row. The entity query skips manual-rate rows so
+        ' that it matches the non-manual rows it is subtracted from.
+        If blnGrp = True Then
+            sSQL = "SELECT ISNULL(SUM(ISNULL(B.Amount,0)),0) AS Amount FROM Trx_CashFlow_Extra_Import_Main A WITH (NOLOCK) " & _
+                   "INNER JOIN Trx_CashFlow_Extra_Import_Mv_Group B WITH (NOLOCK) ON " & _
+                   "     A.Fin_CashFlow_Extra_Import_Code = B.Fin_CashFlow_Extra_Import_Code " & _
+                   "     INNER JOIN M_Period C WITH (NOLOCK) ON A.Fin_Period_Code = C.Fin_Period_Code " & _
+                   "WHERE A.GroupCode = '" & clsData.GroupId & "' AND EntityCode = '" & Replace(sEntityCode, "'", "''") & "' AND " & _
+                   "      A.Fin_Period_Code < '" & Replace(sFin_Period_Code, "'", "''") & "' AND " & _
+                   "      Fin_Year_Code = ISNULL((SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK) " & _
+                   "                              WHERE Fin_Period_Code = '" & Replace(sFin_Period_Code, "'", "''") & "'),0) AND " & _
+                   "      Fin_SubCategoryCode = '" & Replace(sFin_SubCategoryCode, "'", "''") & "' AND " & _
+                   "Fin_TransactionHeaderCode = '" & Replace(sFin_TransactionHeaderCode, "'", "''") & "'"
+        Else
+            sSQL = "SELECT ISNULL(SUM(ISNULL(B.Amount,0)),0) AS Amount FROM Trx_CashFlow_Extra_Import_Main A WITH (NOLOCK) " & _
+                   "INNER JOIN Trx_CashFlow_Extra_Import_Mv_Entity B WITH (NOLOCK) ON " & _
+                   "     A.Fin_CashFlow_Extra_Import_Code = B.Fin_CashFlow_Extra_Import_Code " & _
+                   "     INNER JOIN M_Period C WITH (NOLOCK) ON A.Fin_Period_Code = C.Fin_Period_Code " & _
+                   "WHERE A.GroupCode = '" & clsData.GroupId & "' AND EntityCode = '" & Replace(sEntityCode, "'", "''") & "' AND " & _
+                   "      A.Fin_Period_Code < '" & Replace(sFin_Period_Code, "'", "''") & "' AND " & _
+                   "      Fin_Year_Code = ISNULL((SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK) " & _
+                   "                              WHERE Fin_Period_Code = '" & Replace(sFin_Period_Code, "'", "''") & "'),0) AND " & _
+                   "      ISNULL(ManualRate,0) = 0 AND ISNULL(ManualEquityRate,0) = 0 AND " & _
+                   "      Fin_SubCategoryCode = '" & Replace(sFin_SubCategoryCode, "'", "''") & "' AND " & _
+                   "Fin_TransactionHeaderCode = '" & Replace(sFin_TransactionHeaderCode, "'", "''") & "'"
+        End If
+
+        dsData = clsConnection.gf_ExecuteDataset(sSQL)
+        With dsData
+            If .Tables.Count > 0 Then
+                With .Tables(0)
+                    If .Rows.Count > 0 Then
+                        ' An aggregate with no GROUP BY always returns one row, and ISNULL
+                        ' turns an empty sum into 0. The Decimal result becomes Double in the
+                        ' caller.
+                        gf_RetrieveCFMovPreviousYTD = .Rows(0).Item(0)
+                    End If
+                End With
             End If
-
-            dsData = clsConnection.gf_ExecuteDataset(sSQL)
-            With dsData
-                If .Tables.Count > 0 Then
-                    With .Tables(0)
-                        If .Rows.Count > 0 Then
-                            ' An aggregate with no GROUP BY always returns one row, and ISNULL
-                            ' turns an empty sum into 0. The Decimal result becomes Double in the
-                            ' caller.
-                            gf_RetrieveCFMovPreviousYTD = .Rows(0).Item(0)
-                        End If
-                    End With
-                End If
-            End With
-        Catch ex As Exception
-            ' A failed lookup is passed on to the caller, which then returns False instead of
-            ' storing the full YTD amount as the movement.
-            Throw
-        End Try
+        End With
     End Function
 #End Region
 

@@ -22,70 +22,64 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                     ByRef sDealingEntityCode As String, _
                     ByRef sDealIsReference As String, _
                     ByRef sSubGroupCode As String) As Decimal
-        Try
+        Dim dblPrevYtd As Decimal = 0
+        Dim sSql As String = ""
+        Dim sTable As String = ""
+        Dim dstTemp As DataSet = New DataSet
 
-            Dim dblPrevYtd As Decimal = 0
-            Dim sSql As String = ""
-            Dim sTable As String = ""
-            Dim dstTemp As DataSet = New DataSet
+        If blnSell = True Then
+            sTable = "Trx_AdvInterco_Stock_Import_Detail_Selling"
+        Else
+            sTable = "Trx_AdvInterco_Stock_Import_Detail_Purchase"
+        End If
 
-            If blnSell = True Then
-                sTable = "Trx_AdvInterco_Stock_Import_Detail_Selling"
-            Else
-                sTable = "Trx_AdvInterco_Stock_Import_Detail_Purchase"
+
+        ' SUM without GROUP BY always yields one row, and the outer ISNULL turns an empty
+        ' match into 0. Price is compared as text against the result of
+        ' dbo.Fin_TruncateNumber, so sPrice must come in that same form. Any IsReference text
+        ' other than "No" counts as 1. If the period is not found in M_Period, the year
+        ' subquery yields 0.
+        sSql = "SELECT ISNULL(SUM(ISNULL(B.Quantity,0)),0) AS Quantity " & _
+                    "FROM Trx_AdvInterco_Stock_Import_Main A WITH (NOLOCK)" & _
+                    " INNER JOIN " & sTable & " B WITH (NOLOCK)" & _
+                    " ON " & _
+                    "     A.Fin_AdvInterco_stockImport_Code = B.Fin_AdvInterco_stockImport_Code " & _
+                    "     INNER JOIN M_Period C WITH (NOLOCK) ON A.Fin_Period_Code = C.Fin_Period_Code " & _
+                    "WHERE A.GroupCode = '" & clsData.GroupId & "' AND EntityCode = '" & Replace(sEntityCode, "'", "''") & "' AND " & _
+                    "      IsReference = '" & IIf(sIsReference = "No", "0", "1") & "' AND A.Fin_Period_Code < '" & Replace(sFin_Period_Code, "'", "''") & "' AND " & _
+                    "      Fin_Year_Code = ISNULL((SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK) " & _
+                    "                              WHERE Fin_Period_Code = '" & Replace(sFin_Period_Code, "'", "''") & "'),0) AND ISNULL(ManualRate,0) = 0 AND " & _
+                    "      ISNULL(ManualValue,0) = 0 AND Fin_Adv_StockCode = '" & Replace(sFin_Adv_StockCode, "'", "''") & "' AND " & _
+                    "      dbo.Fin_TruncateNumber(ISNULL(Price,0)) = '" & Replace(sPrice, "'", "''") & "' AND Fin_Dealing_Entity_Code = '" & Replace(sDealingEntityCode, "'", "''") & "' AND " & _
+                    "      DealIsReference = '" & IIf(sDealIsReference = "No", "0", "1") & "'"
+
+        ' An empty sSubGroupCode drops the SubGroupCode filter, so rows of every subgroup are
+        ' summed.
+        If sSubGroupCode <> "" Then
+            sSql += " AND SubGroupCode = '" & Replace(sSubGroupCode, "'", "''") & "'"
+        End If
+
+
+        dstTemp = clsConnection.gf_ExecuteDataset(sSql)
+
+        With dstTemp
+
+            If .Tables.Count > 0 Then
+
+                With .Tables(0)
+
+                    If .Rows.Count > 0 Then
+                        dblPrevYtd = CDec(.Rows(0)(0))
+                    End If
+
+                End With
+
             End If
 
+        End With
 
-            ' SUM without GROUP BY always yields one row, and the outer ISNULL turns an empty
-            ' match into 0. Price is compared as text against the result of
-            ' dbo.Fin_TruncateNumber, so sPrice must come in that same form. Any IsReference text
-            ' other than "No" counts as 1. If the period is not found in M_Period, the year
-            ' subquery yields 0.
-            sSql = "SELECT ISNULL(SUM(ISNULL(B.Quantity,0)),0) AS Quantity " & _
-                        "FROM Trx_AdvInterco_Stock_Import_Main A WITH (NOLOCK)" & _
-                        " INNER JOIN " & sTable & " B WITH (NOLOCK)" & _
-                        " ON " & _
-                        "     A.Fin_AdvInterco_stockImport_Code = B.Fin_AdvInterco_stockImport_Code " & _
-                        "     INNER JOIN M_Period C WITH (NOLOCK) ON A.Fin_Period_Code = C.Fin_Period_Code " & _
-                        "WHERE A.GroupCode = '" & clsData.GroupId & "' AND EntityCode = '" & Replace(sEntityCode, "'", "''") & "' AND " & _
-                        "      IsReference = '" & IIf(sIsReference = "No", "0", "1") & "' AND A.Fin_Period_Code < '" & Replace(sFin_Period_Code, "'", "''") & "' AND " & _
-                        "      Fin_Year_Code = ISNULL((SELECT Fin_Year_Code FROM M_Period WITH (NOLOCK) " & _
-                        "                              WHERE Fin_Period_Code = '" & Replace(sFin_Period_Code, "'", "''") & "'),0) AND ISNULL(ManualRate,0) = 0 AND " & _
-                        "      ISNULL(ManualValue,0) = 0 AND Fin_Adv_StockCode = '" & Replace(sFin_Adv_StockCode, "'", "''") & "' AND " & _
-                        "      dbo.Fin_TruncateNumber(ISNULL(Price,0)) = '" & Replace(sPrice, "'", "''") & "' AND Fin_Dealing_Entity_Code = '" & Replace(sDealingEntityCode, "'", "''") & "' AND " & _
-                        "      DealIsReference = '" & IIf(sDealIsReference = "No", "0", "1") & "'"
+        Return dblPrevYtd
 
-            ' An empty sSubGroupCode drops the SubGroupCode filter, so rows of every subgroup are
-            ' summed.
-            If sSubGroupCode <> "" Then
-                sSql += " AND SubGroupCode = '" & Replace(sSubGroupCode, "'", "''") & "'"
-            End If
-
-
-            dstTemp = clsConnection.gf_ExecuteDataset(sSql)
-
-            With dstTemp
-
-                If .Tables.Count > 0 Then
-
-                    With .Tables(0)
-
-                        If .Rows.Count > 0 Then
-                            dblPrevYtd = CDec(.Rows(0)(0))
-                        End If
-
-                    End With
-
-                End If
-
-            End With
-
-            Return dblPrevYtd
-
-        Catch ex As Exception
-            ' The error is passed to gf_InitializeYTDMov, which logs it and returns False.
-            Throw
-        End Try
     End Function
 
     ''' <summary>
