@@ -69,10 +69,13 @@ Partial Public Class clsAutomationAdvIntercoElimination
             gf_ClearDatatable()
 
             ' Each fill step can stop the export with False before any file is written.
-            If gf_InitializeExcelMain(txtIntercoDesc, cboInvestingCo, chkIsGroup, cboAggregate, ChkRevenueReminder, chkRevenueSegment, chkRevenueAutoReversal, chkRevenueReclassType, ChkUnrealProfReminder, chkUnrealProfAutoReversal, chkUnrealProfReclassType, numTracehold, cboAllocateSegment, cboSegmentAllocateVariance, cboTaxRateCategory, txtRevRemarks, txtUPRemarks, chkRevenueEntitySegment) = False Then xlApp.DisplayAlerts = False : gf_KillExcelProcess(xlApp, xlWorkBook) : Return False
-
-            If gf_InitializeExcelDetail(dgDetailEntry, dgCOASelect, dgCOAExclude, dgvUserDefinePercentage, dgCOAJournal) = False Then xlApp.DisplayAlerts = False : gf_KillExcelProcess(xlApp, xlWorkBook) : Return False
-            If gf_InitializeExcelList() = False Then xlApp.DisplayAlerts = False : gf_KillExcelProcess(xlApp, xlWorkBook) : Return False
+            If gf_InitializeExcelMain(txtIntercoDesc, cboInvestingCo, chkIsGroup, cboAggregate, ChkRevenueReminder, chkRevenueSegment, chkRevenueAutoReversal, chkRevenueReclassType, ChkUnrealProfReminder, chkUnrealProfAutoReversal, chkUnrealProfReclassType, numTracehold, cboAllocateSegment, cboSegmentAllocateVariance, cboTaxRateCategory, txtRevRemarks, txtUPRemarks, chkRevenueEntitySegment) = False _
+                OrElse gf_InitializeExcelDetail(dgDetailEntry, dgCOASelect, dgCOAExclude, dgvUserDefinePercentage, dgCOAJournal) = False _
+                OrElse gf_InitializeExcelList() = False Then
+                xlApp.DisplayAlerts = False
+                gf_KillExcelProcess(xlApp, xlWorkBook)
+                Return False
+            End If
 
             strSaveExcel = "Adv_Interco_Elimination_Setup_" & txtIntercoDesc.Text
             gs_ReplaceFileNameNotAllowSpecialChar(strSaveExcel)
