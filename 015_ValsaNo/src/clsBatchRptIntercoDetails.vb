@@ -161,7 +161,7 @@ Public Class clsBatchRptIntercoDetails
 
             dgvSummary.RowHeadersVisible = False
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -769,6 +769,8 @@ Public Class clsBatchRptIntercoDetails
                                      ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                      ByRef blnContinue As Boolean, _
                                      ByRef sErrorMsg As String) As Boolean
+        Dim xlApp As Excel.Application = Nothing
+        Dim xlWorkBook As Excel.Workbook = Nothing
         Try
             gf_ProcessReport = True
             sErrorMsg = ""
@@ -825,8 +827,7 @@ Public Class clsBatchRptIntercoDetails
                         gclsReport.gf_ExportExcel(rptView, lDataSet, sCurrency, sDataset, sReportFile, sSheetName, sHeading, sLocation, sFilename)
                     End If
 
-                    Dim xlApp As New Excel.Application
-                    Dim xlWorkBook As Excel.Workbook
+                    xlApp = New Excel.Application
                     Dim xlWorkSheet As Excel.Worksheet
 
                     'Open Excel
@@ -867,7 +868,7 @@ Public Class clsBatchRptIntercoDetails
 
                             ' The sheet takes its name from the report text in the row deleted
                             ' just below. Excel rejects names over 31 characters or with
-                            ' characters such as / \ ? * [ ], and the inner catch then takes over.
+                            ' characters such as / \ ? * [ ], and the outer catch then takes over.
                             xlWorkSheet.Name = xlWorkSheet.Cells(5, 1).text()
                             xlWorkSheet.Range("A5").EntireRow.Delete()
 
@@ -882,7 +883,7 @@ Public Class clsBatchRptIntercoDetails
                         Next
 
                     Catch ex As Exception
-                        gf_KillExcelProcess(xlApp, xlWorkBook)
+                        Throw
                     End Try
 
 
@@ -924,6 +925,8 @@ Public Class clsBatchRptIntercoDetails
             If sErrorMsg.Contains("The process cannot access the file") And sErrorMsg.Contains("because it is being used by another process") Then
                 sErrorMsg = "The process cannot access to the Excel file because it is already open"
             End If
+
+            If xlApp IsNot Nothing Then clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
 
             gf_ProcessReport = False
             blnContinue = False
