@@ -590,8 +590,8 @@ Public Class clsCommonCode
                             End If
 
                             If sLatestAcqPeriodEndDate = "" Then
-                                sLatestAcqPeriodEndDate = sEffectiveAcqPeriodEndDatebyYTD
-                                sLatestAcqPeriod = sEffectiveAcqPeriodEndDatebyQTD
+                                sLatestAcqPeriodEndDate = sEffectiveAcqPeriodEndDatebyQTD
+                                sLatestAcqPeriod = sEffectiveAcqPeriodEndDatebyYTD
                             End If
 
                             If CDate(sLatestAcqPeriodEndDate) > CDate(sAcqPeriodEndDate) Then
@@ -600,7 +600,7 @@ Public Class clsCommonCode
                             End If
 
                             If CDate(sAcqPeriodEndDate) > CDate(sCurrentYearEndPeriodEndDate) Then
-                                sErrorMsg = "Your effective " & TransactionYearType.ToLower & " is set on financial year " & txtEffectiveYear.Text.ToLower & " " & TransactionYearType.ToLower & " " & cboEffectivePeriod.Text.ToLower & ", but " & sCalculationMethod & " acquisition was made in financial year " & sAcqFiscalYear.ToLower & " " & TransactionYearType.ToLower & " " & sAASFin_Quater_Code_Before_Yr.ToLower & ". You cannot select " & TransactionYearType.ToLower & " earlier than financial year " & sAcqFiscalYear.ToLower & " " & TransactionYearType.ToLower & " " & sAASFin_Quater_Code_Before_Yr.ToLower & "."
+                                sErrorMsg = "Your effective " & TransactionYearType.ToLower & " is set on financial year " & txtEffectiveYear.Text.ToLower & " " & TransactionYearType.ToLower & " " & cboEffectivePeriod.Text.ToLower & ", but " & sCalculationMethod & " acquisition was made in financial year " & sAcqFiscalYear.ToLower & " " & TransactionYearType.ToLower & " " & sLatestAcqPeriod.ToLower & ". You cannot select " & TransactionYearType.ToLower & " earlier than financial year " & sAcqFiscalYear.ToLower & " " & TransactionYearType.ToLower & " " & sLatestAcqPeriod.ToLower & "."
                                 bBoolean = False
                                 Exit Function
                             End If
@@ -675,8 +675,8 @@ Public Class clsCommonCode
                             End If
 
                             If sLatestAcqPeriodEndDate = "" Then
-                                sLatestAcqPeriodEndDate = sEffectiveAcqPeriodEndDatebyYTD
-                                sLatestAcqPeriod = sEffectiveAcqPeriodEndDatebyQTD
+                                sLatestAcqPeriodEndDate = sEffectiveAcqPeriodEndDatebyQTD
+                                sLatestAcqPeriod = sEffectiveAcqPeriodEndDatebyYTD
                             End If
 
                             If CDate(sLatestAcqPeriodEndDate) > CDate(sAcqPeriodEndDate) Then
@@ -685,7 +685,7 @@ Public Class clsCommonCode
                             End If
 
                             If CDate(sAcqPeriodEndDate) > CDate(sCurrentYearEndPeriodEndDate) Then
-                                sErrorMsg = "Your effective " & TransactionYearType.ToLower & " is set on financial year " & txtEffectiveYear.Text.ToLower & " " & TransactionYearType.ToLower & " " & cboEffectivePeriod.Text.ToLower & ", but " & sCalculationMethod & " acquisition was made in financial year " & sAcqFiscalYear.ToLower & " " & TransactionYearType.ToLower & " " & sAASFin_Quater_Code_Before_Yr.ToLower & ". You cannot select " & TransactionYearType.ToLower & " earlier than financial year " & sAcqFiscalYear.ToLower & " " & TransactionYearType.ToLower & " " & sAASFin_Quater_Code_Before_Yr.ToLower & "."
+                                sErrorMsg = "Your effective " & TransactionYearType.ToLower & " is set on financial year " & txtEffectiveYear.Text.ToLower & " " & TransactionYearType.ToLower & " " & cboEffectivePeriod.Text.ToLower & ", but " & sCalculationMethod & " acquisition was made in financial year " & sAcqFiscalYear.ToLower & " " & TransactionYearType.ToLower & " " & sLatestAcqPeriod.ToLower & ". You cannot select " & TransactionYearType.ToLower & " earlier than financial year " & sAcqFiscalYear.ToLower & " " & TransactionYearType.ToLower & " " & sLatestAcqPeriod.ToLower & "."
                                 bBoolean = False
                                 Exit Function
                             End If
@@ -1231,7 +1231,7 @@ Public Class clsCommonCode
             sSQLCode = "SELECT A.* FROM M_COA_LevelFour A WITH (NOLOCK)" & _
                         " INNER JOIN M_Segmentation B WITH (NOLOCK) ON" & _
                         "      A.Fin_AccountTypeCode = B.Fin_AccountTypeCode" & _
-                        " WHERE A.GroupCode = " & GroupId & " AND " & _
+                        " WHERE A.GroupCode = '" & GroupId & "' AND " & _
                         "      Fin_COA_Code = '" & pf_EscapeQuote(dgDetailEntry.SelectedCells(0).Tag) & "' AND " & _
                         "      A.Fin_AccountTypeCode IS NOT NULL AND "
 
