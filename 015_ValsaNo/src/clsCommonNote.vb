@@ -134,14 +134,17 @@ Public Class clsCommonNote
         Dim drowNote3 As DataRow
         Dim drowNote4 As DataRow
         Try
-            ' The result starts as True and only an exception below turns it False. An iLevel
-            ' other than 2, 3 or 4 adds no row but still returns True.
+            ' The result starts as True and only an exception or a failed removal below turns it
+            ' False. An iLevel other than 2, 3 or 4 adds no row but still returns True.
             gf_SaveRecord = True
 
             ' Every existing note for this code at this level is removed before the new row is
-            ' added, so the table keeps one live note per code. The Boolean result of this call is
-            ' not checked.
-            gf_DeleteRecord(iLevel, sFinCode, dtblL2Note, dtblL3Note, dtblL4Note)
+            ' added, so the table keeps one live note per code. If the removal fails, no row is
+            ' added and False is returned.
+            If Not gf_DeleteRecord(iLevel, sFinCode, dtblL2Note, dtblL3Note, dtblL4Note) Then
+                gf_SaveRecord = False
+                Exit Function
+            End If
 
 
             Select Case iLevel
@@ -199,6 +202,7 @@ Public Class clsCommonNote
 
 
         Try
+            gf_DeleteRecord = True
 
             ' Each level has its own table and key column: level 2 uses Fin_COA_LevelTwo_Code,
             ' level 3 uses Fin_COA_LevelThree_Code, level 4 uses Fin_COA_Code. Any other iLevel
@@ -212,7 +216,7 @@ Public Class clsCommonNote
                         Dim r() As DataRow
                         ' Select returns every row with this code, so duplicate notes are all
                         ' removed, not just the first.
-                        r = dtblL2Note.Select("Fin_COA_LevelTwo_Code = '" & sFinCode & "'")
+                        r = dtblL2Note.Select("Fin_COA_LevelTwo_Code = '" & sFinCode.Replace("'", "''") & "'")
                         If r.Length > 0 Then
                             ' The array is a snapshot taken by Select, so deleting rows does not
                             ' shift it. A row added since the last AcceptChanges leaves the table
@@ -231,7 +235,7 @@ Public Class clsCommonNote
                         Dim iRowCount As Integer
 
                         Dim r() As DataRow
-                        r = dtblL3Note.Select("Fin_COA_LevelThree_Code = '" & sFinCode & "'")
+                        r = dtblL3Note.Select("Fin_COA_LevelThree_Code = '" & sFinCode.Replace("'", "''") & "'")
                         If r.Length > 0 Then
                             For iRowCount = r.Length - 1 To 0 Step -1
                                 r(iRowCount).Delete()
@@ -246,7 +250,7 @@ Public Class clsCommonNote
                         Dim iRowCount As Integer
 
                         Dim r() As DataRow
-                        r = dtblL4Note.Select("Fin_COA_Code = '" & sFinCode & "'")
+                        r = dtblL4Note.Select("Fin_COA_Code = '" & sFinCode.Replace("'", "''") & "'")
                         If r.Length > 0 Then
                             For iRowCount = r.Length - 1 To 0 Step -1
                                 r(iRowCount).Delete()
@@ -258,6 +262,8 @@ Public Class clsCommonNote
             End Select
 
         Catch ex As Exception
+            gf_DeleteRecord = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
