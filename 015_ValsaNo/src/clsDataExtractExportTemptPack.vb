@@ -168,6 +168,7 @@ Public Class clsDataExtractExportTemptPack
 
 
 		Catch ex As Exception
+			Throw
 		End Try
 	End Function
 
