@@ -862,6 +862,7 @@ ErrorFound:
             If gf_AuditTrialInsert(sFormName, "", "", "", ParamCode.Value, "", _
                                    "", "", "", Trim(cboDataSource.Text), Trim(cboDataFormat.Text), "", "", _
                                    strAuditNewData, strAuditModuleCode, True, "") = False Then
+                clsConnection.gf_RollbackTrans()
                 gf_SaveRecord = False
                 GoTo ErrorFound
             End If
@@ -1139,6 +1140,7 @@ ErrorFound:
 
                 If gf_AuditTrialInsert(sFormName, "", "", "", strOldCode, "", "", "", "", strCode, strDesc, _
                                        "", "", "", "Delete", True, "") = False Then
+                    clsConnection.gf_RollbackTrans()
                     gf_DeleteRecord = False
                     GoTo ErrorFound
                 End If
