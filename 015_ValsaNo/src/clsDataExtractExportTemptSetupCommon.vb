@@ -93,6 +93,8 @@ Public Class clsDataExtractExportTemptSetupCommon
                     strDataFormatID = "'5200', '5500', '5620', '5630', '5700', '5800'"
                 Case "600"
                     strDataFormatID = "'6120', '6130', '6250', '6280'"
+                Case Else
+                    strDataFormatID = "''"
             End Select
 
             With cboDataFormat
