@@ -117,6 +117,8 @@ Public Class clsHistoricalValue_Setup
 
             txtEffectiveYear.Text = CurrentYear
 
+            Return True
+
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -213,6 +215,7 @@ Public Class clsHistoricalValue_Setup
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -350,6 +353,7 @@ Public Class clsHistoricalValue_Setup
             Return (gf_Validate)
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -486,7 +490,7 @@ Public Class clsHistoricalValue_Setup
             pParam05.Value = cboL4AccountCode.Text("Fin_COA_Code")
             pParam06.Value = IsDBNumberNull(txtHistoricalRate.Text)
             pParam07.Value = IsDBNumberNull(txtFCurrencyAmt.Text)
-            pParam08.Value = txtRemarks.Text.Replace("'", "''")
+            pParam08.Value = txtRemarks.Text
 
             If Not gf_AuditTrialInsert(sFormName, "", "", "", pParam02.Value, "", "", "", "", "", "", "", "", strLog, sActionType, False, "") Then
                 gf_SaveRecord = False
