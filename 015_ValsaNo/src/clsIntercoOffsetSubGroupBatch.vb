@@ -55,6 +55,8 @@ Public Class clsIntercoOffsetSubGroupBatch
         ' Unticked rows return False straight away and leave Status and Progress untouched.
         If dgvDetail.Rows(intRow).Cells("Select").Value = False Then Return False
 
+        Dim excelApp As Excel.Application = Nothing
+        Dim excelWorkBook As Excel.Workbook = Nothing
         Try
             Dim txtFileName As New DrateTix.FMerge_TextBox
             Dim wsExcel As Excel.Worksheet
@@ -92,10 +94,10 @@ Public Class clsIntercoOffsetSubGroupBatch
             'FOR EXCEL FILE INFO
             bolFoundWs = False
 
-            Dim excelApp As New Excel.Application
+            excelApp = New Excel.Application
 
             excelApp.IgnoreRemoteRequests = True
-            Dim excelWorkBook As Excel.Workbook = excelApp.Workbooks.Open(txtFileName.Text)
+            excelWorkBook = excelApp.Workbooks.Open(txtFileName.Text)
 
             ' After Exit For, wsExcel still points at the matching sheet, and gf_FindLastRow below
             ' relies on that.
@@ -125,6 +127,7 @@ Public Class clsIntercoOffsetSubGroupBatch
             ' Excel is released only after the last row is found and the old error sheet is
             ' removed. From here on the file is read through gf_ExcelConnection instead.
             gf_KillExcelProcess(excelApp, excelWorkBook)
+            excelApp = Nothing
 
             dgvDetail.Rows(intRow).Cells("Status").Value = "Retrieve Interco Balance/Transaction sub-group upload transaction"
             dgvDetail.Rows(intRow).Cells("Progress").Value += 10
@@ -306,11 +309,13 @@ Public Class clsIntercoOffsetSubGroupBatch
             ' 100 here.
             dgvDetail.Rows(intRow).Cells("Progress").Value = 100
             dgvDetail.Rows(intRow).Cells("Status").Style.BackColor = Color.LimeGreen
+            Return True
 
 
         Catch ex As Exception
             ' Any exception shows its message in Status, and the row colour is left unchanged.
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
+            If excelApp IsNot Nothing Then gf_KillExcelProcess(excelApp, excelWorkBook)
             Return False
         End Try
 
