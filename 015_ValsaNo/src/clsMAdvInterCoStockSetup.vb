@@ -302,7 +302,7 @@ Public Class clsMAdvInterCoStockSetup
             End With
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
@@ -1366,7 +1366,7 @@ Public Class clsMAdvInterCoStockSetup
 
                 End With
 
-                strSPName = "Finproc_M_AdvInterCo_Stock_Mainelete"
+                strSPName = "Finproc_M_AdvInterCo_Stock_MainDelete"
 
                 gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, strSPName, sqlStockCodeParam)
             End If
