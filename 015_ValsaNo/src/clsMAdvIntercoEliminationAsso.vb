@@ -143,7 +143,7 @@ Public Class clsMAdvIntercoEliminationAsso
     ''' Rebuilds every entry grid from scratch. Other methods find cells by the column names set
     ''' here ("BookEntity", "DealEntityReference", "SellEntity", "SellingEntity", "Percentage",
     ''' "NCI", "Select", "EntityReference"). The delete helpers also rely on column positions 0 and
-    ''' 1, so renaming or reordering breaks them. Failures are swallowed.
+    ''' 1, so renaming or reordering breaks them. Failures are reported through the error handler.
     ''' </summary>
     Private Overloads Function gf_IntializeForm(ByRef dgDetailEntry As DrateTix.FMerge_DataGridViewEntry, _
                                       ByRef dgCOA As DrateTix.FMerge_DataGridViewEntry, _
@@ -631,7 +631,7 @@ Public Class clsMAdvIntercoEliminationAsso
             End With
 
         Catch ex As Exception
-
+            Call gclsError.gf_ErrorHandler(ex, True)
         Finally
 
         End Try
