@@ -449,7 +449,10 @@ Partial Public Class clsMAdvIntercoEliminationSetup
             End With
 #End Region
 
+            Return True
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
 
     End Function
