@@ -349,8 +349,9 @@ Partial Public Class clsMAdvIntercoEliminationSetup
                             gf_DataGridEntityDeleteInventory(dgCOAAll, InventoryCode)
 
                         Else
-                            ' With fewer than two remaining, nothing is removed and the row stays
-                            ' unticked.
+                            ' With fewer than two remaining, nothing is removed and the tick is
+                            ' restored.
+                            dgCOASelect.Rows(ClickRow).Cells("Select").Value = True
                             Exit Function
                         End If
                         '---------------------------------------------
