@@ -205,6 +205,7 @@ Partial Public Class clsMAdvIntercoEliminationSetup
                 Exit Function
             End If
             FMergeBusiness.clsConnection.gf_CommitTrans()
+            gf_SaveRecord = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
             FMergeBusiness.clsConnection.gf_RollbackTrans()
