@@ -174,6 +174,7 @@ Public Class clsMCompareVer
             End With
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -188,7 +189,7 @@ Public Class clsMCompareVer
 
             iCountValidated = 0
             ' The procedure reports in the output count how many places use this version.
-            gf_Validate(sFinCode, iCountValidated)
+            If Not gf_Validate(sFinCode, iCountValidated) Then gf_Validate = False : Exit Function
 
             ' Any use blocks the delete and shows the "LevelThreeFour" message.
             If iCountValidated > 0 Then
