@@ -349,7 +349,7 @@ Public Class clsMDCFCategory
             End With
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
@@ -1021,7 +1021,7 @@ Public Class clsMDCFCategory
             ds = Nothing
 
         Catch ex As Exception
-            gf_RetrieveRecord = ""
+            Throw
         End Try
     End Function
 
