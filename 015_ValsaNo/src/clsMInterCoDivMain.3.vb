@@ -233,6 +233,7 @@ Partial Public Class clsMInterCoDivMain : Inherits FMergeBusiness.clsData
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
