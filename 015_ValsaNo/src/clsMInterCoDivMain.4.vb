@@ -192,7 +192,7 @@ Partial Public Class clsMInterCoDivMain
                 dblTotalPropDiv = clsExtended.IsDBNumberNull(txtTotalPropDiv.Text)
                 dblTotalRecAndPayable = clsExtended.IsDBNumberNull(txtAmtOwing.Text) + clsExtended.IsDBNumberNull(txtOtherPayable.Text)
 
-                If dblTotalPropDiv <> dblTotalRecAndPayable Then
+                If CDec(dblTotalPropDiv) <> CDec(dblTotalRecAndPayable) Then
                     Call ErrorProvider.SetError(txtAmtOwing, clsError.resourcesError.GetString("TotalAmtNotEqualPropDivAmt"))
                     Call ErrorProvider.SetError(txtOtherPayable, clsError.resourcesError.GetString("TotalAmtNotEqualPropDivAmt"))
                     tabInterCoDiv.SelectTab("TabDivPayRec")
@@ -507,6 +507,10 @@ Partial Public Class clsMInterCoDivMain
             End If
 
         Catch ex As Exception '//error checking
+
+            'Error Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
+            gf_Validate = False
 
         End Try
 
