@@ -307,8 +307,8 @@ Partial Public Class clsMInterCoDivMain
 
     ''' <summary>
     ''' Looks up the record's Code for the audit entry. The result is passed back only through
-    ''' sExistingCode, which keeps its incoming value when no row matches or the query fails,
-    ''' because exceptions are swallowed.
+    ''' sExistingCode, which keeps its incoming value when no row matches. A failed query is
+    ''' passed on to the caller as an exception.
     ''' </summary>
     Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sExistingCode As String) As Boolean
         Try
@@ -335,7 +335,7 @@ Partial Public Class clsMInterCoDivMain
             End With
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
