@@ -53,7 +53,7 @@ Partial Public Class clsMInterCoDivMain
                                     If blnIsEntityLevel = True Then
                                         objDR.Cells("Rate").Value = gf_NumBoxFormatNumber(.Item("ExchangeRate"))
                                         objDR.Cells("ManualRate").Value = .Item("ManualRate")
-                                        objDR.Cells("LocalAmount").Value = FormatNumber(.Item("LocalAmount"), False)
+                                        objDR.Cells("LocalAmount").Value = FormatNumber(IsDBNumberNull(.Item("LocalAmount")), False)
                                         objDR.Cells("EquityRate").Value = gf_NumBoxFormatNumber(.Item("EquityRate"))
                                         objDR.Cells("ManualEquityRate").Value = .Item("ManualEquityRate")
                                     End If
@@ -67,6 +67,7 @@ Partial Public Class clsMInterCoDivMain
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
