@@ -144,6 +144,8 @@ Public Class clsMIntercoTaxRateSetupDetail
                 End If
             End With
 
+            gf_IntializeForm = True
+
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
         End Try
