@@ -268,7 +268,7 @@ Partial Public Class clsMInvTELNODORSetup
                         If .Rows.Count > 0 Then
                             For ii = 0 To (.Rows.Count - 1)
                                 If dgvTranx.Rows.Count > 0 Then
-                                    For jj = 0 To (.Rows.Count - 1)
+                                    For jj = 0 To (dgvTranx.Rows.Count - 1)
                                         If dgvTranx.Rows(jj).Cells("Fin_Period_Code").Value = .Rows(ii).Item("Fin_Period_Code") Then
                                             dgvTranx.Rows(jj).Cells("SalesAmt").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Rows(ii).Item("SalesAmt")), False)
                                             dgvTranx.Rows(jj).Cells("COSAmt").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Rows(ii).Item("COSAmt")), False)
@@ -314,7 +314,7 @@ Partial Public Class clsMInvTELNODORSetup
                             If .Rows.Count > 0 Then
                                 For ii = 0 To (.Rows.Count - 1)
                                     If dgvSales.Rows.Count > 0 Then
-                                        For jj = 0 To (.Rows.Count - 1)
+                                        For jj = 0 To (dgvSales.Rows.Count - 1)
                                             If dgvSales.Rows(jj).Cells("Fin_Period_Code").Value = .Rows(ii).Item("Fin_Period_Code") Then
                                                 dgvSales.Rows(jj).Cells("EstProjectValueAdj").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Rows(ii).Item("EstProjectValueAdj")), False)
                                                 dgvSales.Rows(jj).Cells("AccProjectSalesAdj").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Rows(ii).Item("AccProjectSalesAdj")), False)
@@ -354,7 +354,7 @@ Partial Public Class clsMInvTELNODORSetup
                             If .Rows.Count > 0 Then
                                 For ii = 0 To (.Rows.Count - 1)
                                     If dgvCost.Rows.Count > 0 Then
-                                        For jj = 0 To (.Rows.Count - 1)
+                                        For jj = 0 To (dgvCost.Rows.Count - 1)
                                             If dgvCost.Rows(jj).Cells("Fin_Period_Code").Value = .Rows(ii).Item("Fin_Period_Code") Then
                                                 dgvCost.Rows(jj).Cells("EstProjectCostAdj").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Rows(ii).Item("EstProjectCostAdj")), False)
                                                 dgvCost.Rows(jj).Cells("AccCostAdj").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Rows(ii).Item("AccCostAdj")), False)
@@ -398,7 +398,7 @@ Partial Public Class clsMInvTELNODORSetup
                         If .Rows.Count > 0 Then
                             For ii = 0 To (.Rows.Count - 1)
                                 If dgvDTA.Rows.Count > 0 Then
-                                    For jj = 0 To (.Rows.Count - 1)
+                                    For jj = 0 To (dgvDTA.Rows.Count - 1)
                                         If dgvDTA.Rows(jj).Cells("Fin_Period_Code").Value = .Rows(ii).Item("Fin_Period_Code") Then
                                             dgvDTA.Rows(jj).Cells("DTAAdj").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Rows(ii).Item("DTAAdj")), False)
                                             Exit For
