@@ -107,7 +107,7 @@ Partial Public Class clsMInvTELNODORSetup
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -174,7 +174,7 @@ Partial Public Class clsMInvTELNODORSetup
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
