@@ -477,7 +477,10 @@ Partial Public Class clsMInvTELNODORSetup
                 .RowHeadersVisible = False
             End With
 
+            gf_initializeDGV = True
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_initializeDGV = False
         End Try
     End Function
 
