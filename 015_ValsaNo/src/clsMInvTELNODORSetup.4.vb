@@ -296,8 +296,11 @@ Partial Public Class clsMInvTELNODORSetup
                 End With
             End If
             dtsMain = Nothing
+            Return True
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
@@ -337,7 +340,7 @@ Partial Public Class clsMInvTELNODORSetup
                 End Select
             End If
         Catch ex As Exception
-            ' Unlike gf_IntializeForm, this routine passes errors to the shared handler instead of
+            ' Like gf_IntializeForm, this routine passes errors to the shared handler instead of
             ' dropping them.
             gclsError.gf_ErrorHandler(ex, True)
         End Try

@@ -12,7 +12,10 @@ Public Class InvTELNODORSetupTests
             Dim find As Func(Of String, Control) = Function(s) frm.Controls.Find(s, True)(0)
             ' Load ends by setting blnLoadForm to False; its lookups need the database.
             frm.GetType().GetField("blnLoadForm", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(frm, False)
-            find("cboPeriod").Text = "Jan 2026"
+            ' The period change reports the database error of its grid load.
+            Using New MessageBoxCloser
+                find("cboPeriod").Text = "Jan 2026"
+            End Using
 
             find("txtDeferTax").Text = "2400"
             find("txtUnrealProf").Text = "20000"
