@@ -878,8 +878,10 @@ Partial Public Class clsMInvTELNODORSetup : Inherits clsData
                     End If
                 End With
             End If 'iType = TYPE.Tranx Or iType = TYPE.Sales Or iType = TYPE.Cost Or iType = TYPE.UnrealizedProfit Or iType = TYPE.DTA Or iType = TYPE.Disposal
+            Return True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, False)
+            Return False
         End Try
     End Function
 #End Region
