@@ -131,7 +131,9 @@ Partial Public Class clsMInvTELNODORSetup
                     End With
                 End If
             End With
+            gf_RetrieveInitializeLinkSetup = True
         Catch ex As Exception
+            gf_RetrieveInitializeLinkSetup = False
         End Try
     End Function
 #End Region
@@ -326,7 +328,8 @@ Partial Public Class clsMInvTELNODORSetup
 
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_Validate = False
         End Try
     End Function
 
@@ -358,7 +361,8 @@ Partial Public Class clsMInvTELNODORSetup
             If gf_Validate(ErrorProvider, cboTaxExpRealisation, False) = False Then : tabAdvanceInterco.SelectTab("TabAccAmtSetup") : gf_Validate = False : Exit Function : End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_Validate = False
         End Try
     End Function
 #End Region
