@@ -501,7 +501,7 @@ Partial Public Class clsMInvTELNODORSetup
             UnrealProfRecognisedBF.Value = IsDBNumberNull(txtUnrealProfReconBF.Text)
             Fin_TaxRateCatCode.Value = cboTaxRateCategory.Text("Fin_TaxRateCode")
             Fin_DeferTaxCode.Value = cboDeferTax.Text("Fin_COA_Code")
-            DeferTaxAmt.Value = txtDeferTax.Text
+            DeferTaxAmt.Value = IsDBNumberNull(txtDeferTax.Text)
             Fin_TaxExpensesCode.Value = cboTaxExp.Text("Fin_COA_Code")
 
             Fin_TaxExpCodeRealisation.Value = cboTaxExpRealisation.Text("Fin_COA_Code")
