@@ -362,7 +362,10 @@ Partial Public Class clsMInvTELNODORSetup
                 sOperation = "Insert"
             Else
                 '2014.07.02
-                gf_RetrieveRecord(sFinCode, sNewField)
+                If gf_RetrieveRecord(sFinCode, sNewField) = False Then
+                    gf_SaveMainRecord = False
+                    Exit Function
+                End If
                 ' sNewField holds the stored code. When it differs from the entered code,
                 ' sOldField becomes the change message for the audit entry. It stays empty when
                 ' the code is unchanged.

@@ -84,9 +84,11 @@ Partial Public Class clsMInvTELNODORSetup
                     End With
                 End If
             End With
+            gf_RetrieveRecord = True
 
         Catch ex As Exception
-
+            gf_RetrieveRecord = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -127,7 +129,10 @@ Partial Public Class clsMInvTELNODORSetup
             If blnAll = True Then
                 ' Read the code before MainDelete runs, while the main row still exists, so
                 ' the audit entry can record it.
-                gf_RetrieveRecord(sFinCode, sExistingCode)
+                If gf_RetrieveRecord(sFinCode, sExistingCode) = False Then
+                    clsConnection.gf_RollbackTrans()
+                    Return False
+                End If
                 ' The audit entry is written before the main row is deleted. If it fails, the
                 ' rollback also undoes the detail delete above and the method returns False.
                 If clsExtended.gf_AuditTrialInsert(sFormName, sNewGroupCode, sNewFin_InvTELNODORSetupCode, "", _
