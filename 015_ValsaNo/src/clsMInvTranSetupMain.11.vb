@@ -138,6 +138,7 @@ Partial Public Class clsMInvTranSetupMain
                                             ' The filter is set after the grid is filled, so it
                                             ' names the year now displayed.
                                             cboYearFilter.ReturnID(sFinYearCode, "Fin_Year_Code")
+                                            Return True
                                         End If
                                     End With
                                 End If
