@@ -123,6 +123,7 @@ Partial Public Class clsMInvTranSetupMain
                     End With
                 End If
             End With
+            Return True
         Catch ex As Exception
             ' The error is reported before returning False.
             gclsError.gf_ErrorHandler(ex, True)
