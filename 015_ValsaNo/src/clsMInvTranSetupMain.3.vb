@@ -276,6 +276,7 @@ Partial Public Class clsMInvTranSetupMain
             ' above.
             Call gf_VarTotalComputation(dgvJournalEntry, txtTotalDebit, txtTotalCredit, txtVariance)
 
+            gf_IntializeForm = True
             Exit Function
 
         Catch ex As Exception
