@@ -139,6 +139,7 @@ Partial Public Class clsMInvTranSetupMain
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 #End Region
@@ -401,6 +402,7 @@ Partial Public Class clsMInvTranSetupMain
             ' is taken from the rounded totals. Debit 100.60 and credit 100.40 show as 101 and
             ' 100, giving a variance of 1.
             txtVariance.Text = FormatNumber(IsDBNumberNull(txtTotalDebit.Text) - IsDBNumberNull(txtTotalCredit.Text), False)
+            Return True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
