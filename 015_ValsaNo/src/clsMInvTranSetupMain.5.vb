@@ -133,7 +133,8 @@ Partial Public Class clsMInvTranSetupMain
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
 
     End Function
@@ -245,7 +246,8 @@ Partial Public Class clsMInvTranSetupMain
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
 
     End Function
