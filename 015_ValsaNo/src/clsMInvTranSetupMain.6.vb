@@ -157,7 +157,8 @@ Partial Public Class clsMInvTranSetupMain
                         If iLatestChangeEachPeriodAmt <> Nothing Then
                             dtCompEachPeriodAmt = New DataTable
                             gs_ComputeEachPeriodAmtTable(dtCompEachPeriodAmt, iRemainUsefulLife, numRemainUnrealProf)
-                            dblComputedEachPeriodAmt = dtCompEachPeriodAmt.Compute("SUM(AmortisedAmt)", "")
+                            If dtCompEachPeriodAmt.Rows.Count > 0 Then _
+                                dblComputedEachPeriodAmt = dtCompEachPeriodAmt.Compute("SUM(AmortisedAmt)", "")
                         End If
 
                         If blnSaveEvent Then
@@ -320,7 +321,8 @@ Partial Public Class clsMInvTranSetupMain
                 If iLatestChangeEachPeriodAmt <> Nothing Then
                     dtCompEachPeriodAmt = New DataTable
                     gs_ComputeEachPeriodAmtTable(dtCompEachPeriodAmt, iRemainUsefulLife, numRemainUnrealProf)
-                    dblComputedEachPeriodAmt = dtCompEachPeriodAmt.Compute("SUM(AmortisedAmt)", "")
+                    If dtCompEachPeriodAmt.Rows.Count > 0 Then _
+                        dblComputedEachPeriodAmt = dtCompEachPeriodAmt.Compute("SUM(AmortisedAmt)", "")
 
                     dblEachPeriodAmt = dblComputedEachPeriodAmt + iLatestChangeLastPeriodAmt
 
@@ -341,6 +343,7 @@ Partial Public Class clsMInvTranSetupMain
 
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             Return False
         End Try
 
