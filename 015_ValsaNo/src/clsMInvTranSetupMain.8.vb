@@ -65,14 +65,14 @@ Partial Public Class clsMInvTranSetupMain
                                 ' -1, meaning the regional default digits. The result is a
                                 ' formatted string, such as 1234.5 becoming "1,234.50" under a
                                 ' two-decimal, comma-grouped setting. That string then reaches a
-                                ' Decimal parameter.
-                                prmUpBalBf.Value = IsDBNumberNull(FormatNumber(.Rows(i)("UpBalBf"), True))
-                                prmUpAdj.Value = IsDBNumberNull(FormatNumber(.Rows(i)("UpAdj"), True))
-                                prmUpDepn.Value = IsDBNumberNull(FormatNumber(.Rows(i)("UpDepn"), True))
-                                prmDTABalBf.Value = IsDBNumberNull(FormatNumber(.Rows(i)("DTABalBf"), True))
-                                prmDTAAdjDepn.Value = IsDBNumberNull(FormatNumber(.Rows(i)("DTAAdjDepn"), True))
-                                prmDTAAdjTax.Value = IsDBNumberNull(FormatNumber(.Rows(i)("DTAAdjTax"), True))
-                                prmDTAReversal.Value = IsDBNumberNull(FormatNumber(.Rows(i)("DTAReversal"), True))
+                                ' Decimal parameter. A blank amount is taken as 0 before formatting.
+                                prmUpBalBf.Value = FormatNumber(IsDBNumberNull(.Rows(i)("UpBalBf")), True)
+                                prmUpAdj.Value = FormatNumber(IsDBNumberNull(.Rows(i)("UpAdj")), True)
+                                prmUpDepn.Value = FormatNumber(IsDBNumberNull(.Rows(i)("UpDepn")), True)
+                                prmDTABalBf.Value = FormatNumber(IsDBNumberNull(.Rows(i)("DTABalBf")), True)
+                                prmDTAAdjDepn.Value = FormatNumber(IsDBNumberNull(.Rows(i)("DTAAdjDepn")), True)
+                                prmDTAAdjTax.Value = FormatNumber(IsDBNumberNull(.Rows(i)("DTAAdjTax")), True)
+                                prmDTAReversal.Value = FormatNumber(IsDBNumberNull(.Rows(i)("DTAReversal")), True)
 
                                 gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, m_strSQL, _
                                     prmFin_InvTranSetupCode, _
@@ -346,7 +346,7 @@ Partial Public Class clsMInvTranSetupMain
                             prmFin_COA_Code.Value = drTmp(i)(1)
                             prmDebit.Value = FormatNumber(drTmp(i)(2), True)
                             prmCredit.Value = FormatNumber(drTmp(i)(3), True)
-                            prmForex_Rate.Value = FormatNumber(drTmp(i)(4), True)
+                            prmForex_Rate.Value = drTmp(i)(4)
                             prmForex_Debit.Value = FormatNumber(drTmp(i)(5), True)
                             prmForex_Credit.Value = FormatNumber(drTmp(i)(6), True)
 
