@@ -140,11 +140,11 @@ Partial Public Class clsMInvTranSetupMain
                             ' rate, forex debit and forex credit. The column order of
                             ' dtDispAdjDetail must stay in step with this.
                             pFin_COA_Code.Value = dtJournalDetail(intj).Item(1)
-                            pDebit.Value = IsDBNumberNull(FormatNumber(dtJournalDetail(intj).Item(2), True))
-                            pCredit.Value = IsDBNumberNull(FormatNumber(dtJournalDetail(intj).Item(3), True))
-                            pForex_Rate.Value = IsDBNumberNull(FormatNumber(dtJournalDetail(intj).Item(4), True))
-                            pForex_Debit.Value = IsDBNumberNull(FormatNumber(dtJournalDetail(intj).Item(5), True))
-                            pForex_Credit.Value = IsDBNumberNull(FormatNumber(dtJournalDetail(intj).Item(6), True))
+                            pDebit.Value = FormatNumber(IsDBNumberNull(dtJournalDetail(intj).Item(2)), True)
+                            pCredit.Value = FormatNumber(IsDBNumberNull(dtJournalDetail(intj).Item(3)), True)
+                            pForex_Rate.Value = IsDBNumberNull(dtJournalDetail(intj).Item(4))
+                            pForex_Debit.Value = FormatNumber(IsDBNumberNull(dtJournalDetail(intj).Item(5)), True)
+                            pForex_Credit.Value = FormatNumber(IsDBNumberNull(dtJournalDetail(intj).Item(6)), True)
                             PAccType.Value = dtJournalDetail(intj).Item("AccType")
 
                             Call gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sSQL, _
@@ -227,8 +227,10 @@ Partial Public Class clsMInvTranSetupMain
                 txtTaxRateCategory.Text = gf_NumBoxFormatNumber(dbTaxRateDetail)
             End If
 
+            Return True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 #End Region
