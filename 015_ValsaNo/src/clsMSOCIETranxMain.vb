@@ -73,6 +73,8 @@ Public Class clsMSOCIETranxMain
                 .ReturnValue = "Description"
             End With
 
+            gf_IntializeForm = True
+
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -255,6 +257,7 @@ Public Class clsMSOCIETranxMain
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            Return False
         End Try
 
     End Function
@@ -382,6 +385,8 @@ Public Class clsMSOCIETranxMain
                                                     New SqlParameter() _
                                                     {pFinMainCategoryCode, pGroupCode, pCode, pDescription, _
                                                      pType, pLoginID, IIf(sFinMainCategoryCode = "", pFinMainCategoryCodeReturn, Nothing)})
+
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
