@@ -214,6 +214,7 @@ Public Class clsMSOCIETranxSub
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            Return False
         End Try
     End Function
 
@@ -231,7 +232,9 @@ Public Class clsMSOCIETranxSub
             End If
 
             Dim iCountValidated As Integer = 0
-            gf_Validate(sFinSubCategoryCode, iCountValidated)
+            If Not gf_Validate(sFinSubCategoryCode, iCountValidated) Then
+                Return False
+            End If
 
             ' Any count above zero from the procedure stops with the LevelThreeFour message.
             If iCountValidated > 0 Then
