@@ -231,6 +231,7 @@ Public Class clsMSOPLInvtAdj
             Return gf_Validate
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            Return False
         End Try
     End Function
     Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef iType As Integer, _
@@ -279,6 +280,7 @@ Public Class clsMSOPLInvtAdj
             Return gf_Validate
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            Return False
         End Try
     End Function
     ''' <summary>
@@ -293,7 +295,9 @@ Public Class clsMSOPLInvtAdj
                 Return False
             End If
             iCountValidated = 0
-            gf_Validate(sFinSubCategoryCode, iCountValidated)
+            If gf_Validate(sFinSubCategoryCode, iCountValidated) = False Then
+                Return False
+            End If
             If iCountValidated > 0 Then
                 gclsError.gf_ErrorHandler("LevelThreeFour", MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
                 Return False
