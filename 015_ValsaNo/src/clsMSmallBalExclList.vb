@@ -617,7 +617,7 @@ Public Class clsMSmallBalExclList
             Return gf_Validate
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
-            Exit Function
+            Return False
         End Try
     End Function
 
@@ -686,7 +686,9 @@ Public Class clsMSmallBalExclList
 
             iCountValidated = 0
 
-            Call gf_Validate(sFinCode, iCountValidated)
+            If gf_Validate(sFinCode, iCountValidated) = False Then
+                Return False
+            End If
             If iCountValidated > 0 Then
                 '-- Delete validate fail because had referenced --
                 'Can't Delete. Record has been used by other form.
@@ -819,6 +821,7 @@ Public Class clsMSmallBalExclList
 
             If clsExtended.gf_AuditTrialInsert(sFormName, "", "", "", parCode.Value, "", "", "", _
                                       "", "", "", "", "", sAlertText, sAction, True, "") = False Then
+                clsConnection.gf_RollbackTrans()
                 Return False
             End If
 
@@ -975,6 +978,7 @@ Public Class clsMSmallBalExclList
 
                 If clsExtended.gf_AuditTrialInsert(sFormName, "", "", "", sAlertText, "", "", "", _
                                           "", "", "", "", "", "", "Delete", True, "") = False Then
+                    clsConnection.gf_RollbackTrans()
                     Return False
                 End If
 
