@@ -509,8 +509,8 @@ ByRef txtDr As DrateTix.FMerge_TextBox, ByRef txtCr As DrateTix.FMerge_TextBox) 
     End Function
 
     ''' <summary>
-    ''' Returns 1 when the group has at least one saved profile, and 0 otherwise. An exception also
-    ''' gives 0, which makes the save skip the delete audit entry.
+    ''' Returns 1 when the group has at least one saved profile, and 0 otherwise. An exception is
+    ''' passed on to the caller.
     ''' </summary>
     Function gf_RetrieveDeleteRecord() As Integer
 
@@ -543,7 +543,7 @@ ByRef txtDr As DrateTix.FMerge_TextBox, ByRef txtCr As DrateTix.FMerge_TextBox) 
             End With
 
         Catch ex As Exception
-            gf_RetrieveDeleteRecord = 0
+            Throw
         End Try
 
     End Function
@@ -611,6 +611,8 @@ ByRef txtDr As DrateTix.FMerge_TextBox, ByRef txtCr As DrateTix.FMerge_TextBox) 
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_RetrieveRecord = False
         End Try
 
     End Function
