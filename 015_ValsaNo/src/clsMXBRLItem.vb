@@ -456,7 +456,9 @@ Public Class clsMXBRLItem
             End If
 
             iCountValidated = 0
-            gf_Validate(sFinCode, iCountValidated)
+            If Not gf_Validate(sFinCode, iCountValidated) Then
+                Return False
+            End If
 
             If iCountValidated > 0 Then
 
@@ -600,6 +602,7 @@ Public Class clsMXBRLItem
             End If
 
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, ls_proc, prmFin_XBRL_Item_Code, prmGroupCode, prmCode, prmDescription, prmFin_XBRL_Section_Code, prmElementID, prmElementLabel, prmRemarks, prmAmountType, prmValueType, IIf(sFinCode = "", prmFin_XBRL_Item_CodeReturn, Nothing))
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
