@@ -252,7 +252,7 @@ Public Class clsMXBRLLinkageCOA
             End With
 
         Catch objException As Exception
-
+            gclsError.gf_ErrorHandler(objException)
         End Try
 
     End Function
