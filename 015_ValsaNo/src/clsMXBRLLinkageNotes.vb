@@ -179,7 +179,7 @@ Public Class clsMXBRLLinkageNotes
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -496,6 +496,7 @@ Public Class clsMXBRLLinkageNotes
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -582,6 +583,7 @@ Public Class clsMXBRLLinkageNotes
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_ValidateDGVCategory = False
         End Try
     End Function
 
