@@ -323,6 +323,7 @@ Public Class clsMXBRLLinkageOCI
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
