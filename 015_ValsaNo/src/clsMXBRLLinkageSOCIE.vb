@@ -443,6 +443,7 @@ Public Class clsMXBRLLinkageSOCIE
             Return gf_Validate
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
