@@ -409,6 +409,7 @@ Public Class clsMXBRLMainCategory
             Return gf_Validate
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -426,7 +427,9 @@ Public Class clsMXBRLMainCategory
 
             Dim iCountValidated As Integer = 0
 
-            gf_Validate(sFinCode, iCountValidated)
+            If gf_Validate(sFinCode, iCountValidated) = False Then
+                Return False
+            End If
 
             If iCountValidated > 0 Then
                 gclsError.gf_ErrorHandler("LevelThreeFour", MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
@@ -555,6 +558,7 @@ Public Class clsMXBRLMainCategory
                                          , , , , sRemarks _
                                          , sAction _
                                          ) = False Then
+                clsConnection.gf_RollbackTrans()
                 gf_SaveRecord = False
                 Exit Function
             End If
@@ -692,6 +696,7 @@ Public Class clsMXBRLMainCategory
                                              , , , , , sExistingSetCode _
                                              , , , , , "Delete" _
                                              ) = False Then
+                    clsConnection.gf_RollbackTrans()
                     gf_DeleteRecord = False
                     Exit Function
                 End If
