@@ -437,7 +437,9 @@ Public Class clsMXBRLSection
             End If
 
             iCountValidated = 0
-            Call gf_Validate(sFinCode, iCountValidated)
+            If gf_Validate(sFinCode, iCountValidated) = False Then
+                Return False
+            End If
 
             ' A positive count from Finproc_M_XBRL_SectionDeleteValidated blocks the action with
             ' the LevelThreeFour message.
@@ -582,6 +584,7 @@ Public Class clsMXBRLSection
             ' stays empty and only the action, code and set code are passed.
             If clsExtended.gf_AuditTrialInsert(sFormName, "", "", "", prmCode.Value, "", "", _
                                                "", "", cboXBRLSet.Text("Code"), "", "", "", sAuditTrail, sAction, True, "") = False Then
+                clsConnection.gf_RollbackTrans()
                 gf_SaveRecord = False
                 Exit Function
             End If
@@ -716,6 +719,7 @@ Public Class clsMXBRLSection
 
                 If clsExtended.gf_AuditTrialInsert(sFormName, "", "", "", sCode, "", "", _
                                      "", "", sSetCode, "", "", "", "", "Delete", True, "") = False Then
+                    clsConnection.gf_RollbackTrans()
                     gf_DeleteRecord = False
                     Exit Function
                 End If
