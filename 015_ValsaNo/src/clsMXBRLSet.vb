@@ -93,6 +93,7 @@ Public Class clsMXBRLSet
                 .ReturnValue = "Description"
             End With
 
+            gf_IntializeForm = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -253,6 +254,7 @@ Public Class clsMXBRLSet
             End With
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
@@ -274,7 +276,10 @@ Public Class clsMXBRLSet
 
             iCountValidated = 0
             ' The usage count comes back through the ByRef iCountValidated, which starts at 0.
-            gf_Validate(sFinCode, iCountValidated)
+            If Not gf_Validate(sFinCode, iCountValidated) Then
+                gf_Validate = False
+                Exit Function
+            End If
             If iCountValidated > 0 Then
                 gclsError.gf_ErrorHandler("LevelThreeFour", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                 gf_Validate = False
@@ -392,6 +397,7 @@ Public Class clsMXBRLSet
             ' The return parameter is passed only for inserts. Updates send Nothing in that
             ' position.
             Call clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSPName, ParaCode, ParaGroupCode, ParaDision, ParaDescription, ParaCurrency, ParaMethodBS, ParaMethodPL, IIf(sFinCode = "", ParaCodeReturn, Nothing))
+            gf_SaveRecord = True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
