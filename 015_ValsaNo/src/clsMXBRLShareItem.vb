@@ -182,6 +182,7 @@ Public Class clsMXBRLShareItem
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
+            gf_Validate = False
         End Try
     End Function
 
@@ -275,6 +276,7 @@ Public Class clsMXBRLShareItem
                                         prmXBRLSetCode, _
                                         prmElementID, _
                                         IIf(sFinCode = "", prmReturnFinCode, Nothing))
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
