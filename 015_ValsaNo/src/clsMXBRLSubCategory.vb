@@ -388,6 +388,7 @@ Public Class clsMXBRLSubCategory
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
 
     End Function
@@ -436,6 +437,7 @@ Public Class clsMXBRLSubCategory
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
 
     End Function
@@ -463,8 +465,11 @@ Public Class clsMXBRLSubCategory
             End If
 
             iCountValidated = 0
-            ' Only the output count is used. If the procedure call fails, the count stays 0.
-            gf_Validate(sFinCode, iCountValidated)
+            ' A failed procedure call blocks the delete. Otherwise only the output count is used.
+            If Not gf_Validate(sFinCode, iCountValidated) Then
+                gf_Validate = False
+                Exit Function
+            End If
 
             'Level3&4 delete Validation
             If iCountValidated > 0 Then
@@ -536,7 +541,7 @@ Public Class clsMXBRLSubCategory
 
     ''' <summary>
     ''' Inserts when sFinCode is empty and updates otherwise. An audit row is written first, and if
-    ''' that fails nothing is saved. Nothing sets the result to True.
+    ''' that fails nothing is saved. Returns True once the save procedure has run.
     ''' </summary>
     Public Overloads Function gf_SaveRecord(ByRef sFinCode As String, ByRef txtCode As DrateTix.FMerge_TextBox, _
                                     ByRef txtDescription As DrateTix.FMerge_TextBox, _
@@ -657,6 +662,8 @@ Public Class clsMXBRLSubCategory
                                                      sqlPara_ColumnID, sqlPara_Label, _
                                                      sqlPara_IsTotal, _
                                                       IIf(sFinCode = "", sqlPara_ClinicNumberReturn, Nothing))
+
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
