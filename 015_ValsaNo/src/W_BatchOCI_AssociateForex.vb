@@ -320,7 +320,12 @@ Public Class W_BatchOCI_AssociateForex
         Dim lngMessage As Integer
         Dim pclsProcessTrans As Thread
         If Me.cboBatch.Text = "" Then Exit Sub
-        lngMessage = Me.pclsOCIAssociateForex.gf_RetrieveDeleteRecord(Me.cboBatch.Text)
+        Try
+            lngMessage = Me.pclsOCIAssociateForex.gf_RetrieveDeleteRecord(Me.cboBatch.Text)
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            Exit Sub
+        End Try
         ' A result of 0 stops the delete. Any other value goes to the confirm prompt.
         If lngMessage = 0 Then Exit Sub
         With Me.pclsOCIAssociateForex

@@ -112,6 +112,7 @@ Public Class clsOCIAssociateForex
             ' skips this line.
             txtCurRate.Text = "1"
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -374,9 +375,9 @@ Public Class clsOCIAssociateForex
                 End With
             End If
         Catch ex As Exception
-            ' Any failure is reported as "no existing batch", so gf_SaveRecord writes no delete
-            ' audit entry in that case.
-            gf_RetrieveDeleteRecord = 0
+            ' Any failure is passed on to the caller, so gf_SaveRecord rolls back rather than
+            ' deleting without a delete audit entry.
+            Throw
         End Try
     End Function
 
@@ -444,7 +445,7 @@ Public Class clsOCIAssociateForex
                         ' grid is empty, nothing is filled in.
                         If dsData.Tables(0).Rows.Count > 0 Then
                             cboBatch.Text = dsData.Tables(0).Rows(0)("BatchName")
-                            txtAggregate.Text = clsExtended.IsDBStrNull(Trim(dsData.Tables(0).Rows(0)("AggregateCode")))
+                            txtAggregate.Text = Trim(clsExtended.IsDBStrNull(dsData.Tables(0).Rows(0)("AggregateCode")))
 
                             For i = 0 To .Rows.Count - 1
                                 ' The filter is built from the cell tags, so both tags must hold
@@ -481,6 +482,7 @@ Public Class clsOCIAssociateForex
                 End With
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
