@@ -76,7 +76,8 @@ Public Class clsOCIMinorityShareofprofit
             FMergeBusiness.clsExtended.gf_retrieveLookUpPeriod(cboToPeriod, "")
             lblToPeriod.Text = pgTransactionYearType
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_IntializeForm = False
         End Try
     End Function
 
@@ -197,7 +198,7 @@ Public Class clsOCIMinorityShareofprofit
                                                                         strCompany, _
                                                                         pgTransactionYearType & " " & cboToPeriod.Text))
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 End Class
