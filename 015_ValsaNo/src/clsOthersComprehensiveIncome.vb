@@ -52,7 +52,7 @@ Public Class clsOthersComprehensiveIncome
                 .Columns.Insert(0, New DrateTix.FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(0).HeaderText = "Main Transaction"
                 .Columns(0).Tag = "Fin_OtherCategoryCode"
-                .Columns(0).Width = Len(.Columns(0).HeaderText) * 1
+                .Columns(0).Width = Len(.Columns(0).HeaderText) * 30
 
                 .Columns.Insert(1, New DrateTix.FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Sub Transaction"
