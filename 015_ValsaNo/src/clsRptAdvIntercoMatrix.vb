@@ -106,6 +106,7 @@ Public Class clsRptAdvIntercoMatrix
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
