@@ -679,11 +679,12 @@ Public Class clsRptCFEffectExRateChangesSimulation
                 Process.Start(startInfo)
             End If
         Catch ex As Exception
-            ' Errors in this method are not shown to the user. The caller only sees False, and
-            ' Excel is still shut down.
+            ' Excel is shut down before the error is shown to the user, and the caller sees False.
             gf_ChangeWorksheetName = False
             appExcel.DisplayAlerts = False
             Call clsExtended.gf_KillExcelProcess(appExcel, wkbExcel)
+            'Call Function in Error Class for Error Catching
+            gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
         End Try
 
     End Function

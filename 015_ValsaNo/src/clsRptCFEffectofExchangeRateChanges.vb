@@ -641,10 +641,11 @@ Public Class clsRptCFEffectofExchangeRateChanges
 
         Catch ex As Exception
             ' Alerts go off before the instance is released, so the unsaved workbook raises no
-            ' save prompt. No message is shown from this method.
+            ' save prompt. The error is shown once Excel is shut down.
             gf_ChangeWorksheetName = False
             objExcel.DisplayAlerts = False
             FMergeBusiness.clsExtended.gf_KillExcelProcess(objExcel, objWb)
+            gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
         End Try
     End Function
 End Class
