@@ -148,7 +148,7 @@ Public Class clsRptCFReconWorkingAcc
                 clsData.ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, sFormText1, sRptName, sReportFilePath, sEntityText, sReportTitle1))
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -255,7 +255,7 @@ Public Class clsRptCFReconWorkingAcc
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
 
