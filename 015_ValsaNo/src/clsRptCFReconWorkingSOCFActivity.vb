@@ -231,7 +231,7 @@ Public Class clsRptCFReconWorkingSOCFActivity
                 clsData.ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dsReport, sFormText1, sRptName, sReportFilePath, sEntityText, sReportTitle1))
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
