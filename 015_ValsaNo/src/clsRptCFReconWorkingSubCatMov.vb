@@ -181,6 +181,7 @@ Public Class clsRptCFReconWorkingSubCatMov
                 ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dstResult, sFinalReportTitle, stemplateName, sRDLCname, sSubHeader, sheader))
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
 
         End Try
     End Sub
