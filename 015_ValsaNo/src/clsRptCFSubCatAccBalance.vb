@@ -41,6 +41,7 @@ Public Class clsRptCFSubCatAccBalance
                 .WhereClause = "WHERE GroupCode='" & GroupId & "' AND MainCategoryCode IN (1,2,3,4,5)"
                 .ReturnValue = "Description"
             End With
+            Return True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
