@@ -384,13 +384,13 @@ Public Class clsRptCFWReconErrorTrackTool
                     oXLS_Application = New Microsoft.Office.Interop.Excel.Application
                     ' Missing.Value leaves each optional argument of Workbooks.Open at Excel's
                     ' default.
-                    oXLS_WorkBook = oXLS_Application.Workbooks.Open(sLocation & "\" & sCompanyShortDesc & ".xls",
-                                        Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value, _
-                                        Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value, _
-                                        Missing.Value, Missing.Value, Missing.Value, Missing.Value)
-                    oXLS_Application.Visible = False
-
                     Try
+                        oXLS_WorkBook = oXLS_Application.Workbooks.Open(sLocation & "\" & sCompanyShortDesc & ".xls",
+                                            Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value, _
+                                            Missing.Value, Missing.Value, Missing.Value, Missing.Value, Missing.Value, _
+                                            Missing.Value, Missing.Value, Missing.Value, Missing.Value)
+                        oXLS_Application.Visible = False
+
                         For Each oXLS_CurrentSheet In oXLS_WorkBook.Worksheets
                             With oXLS_CurrentSheet
                                 ' ActiveWindow follows the active sheet, so each sheet is
@@ -439,6 +439,7 @@ Public Class clsRptCFWReconErrorTrackTool
 
                     Catch ex1 As Exception
                         gf_KillExcelProcess(oXLS_Application, oXLS_WorkBook)
+                        Throw
                     End Try
                     pclsProfitLoss.gf_SaveExcelFile(oXLS_Application, _
                                                     oXLS_CurrentSheet, _
@@ -464,6 +465,8 @@ Public Class clsRptCFWReconErrorTrackTool
                     sErrorMsg = "The process cannot access to the Excel file because it is already open"
                 End If
                 gclsError.gf_ErrorHandler(sErrorMsg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
+            Else
+                gclsError.gf_ErrorHandler(ex, True)
             End If
             Return False
         End Try
