@@ -386,7 +386,7 @@ Public Class clsRptCashFlowExtraListing
                     Case "FiscalYear"
                         strTitle = strTitle & " (YTD)"
                     Case "Fin_Quater_Code"
-                        strTitle = strTitle & "_Quarter " & strPeriod & " (Quarterly)"
+                        strTitle = strTitle & "_Quarter " & strPeriod & " (YTD)"
                     Case "FiscalPeriod"
                         strTitle = strTitle & "_Period " & strPeriod & " (YTD)"
                 End Select
@@ -552,6 +552,7 @@ Public Class clsRptCashFlowExtraListing
             ' failed.
             objMyConn.DisplayAlerts = False
             gf_KillExcelProcess(objMyConn, objMyNewBook)
+            gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
         End Try
     End Function
 End Class
