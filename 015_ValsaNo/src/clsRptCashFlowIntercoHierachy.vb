@@ -99,6 +99,7 @@ Public Class clsRptCashFlowIntercoHierachy
             ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, mDs, mReportName, mDatasourceName, mReportPath, mstrGroup, ""))
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
