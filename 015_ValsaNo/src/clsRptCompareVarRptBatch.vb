@@ -312,7 +312,7 @@ Public Class clsRptCompareVarRptBatch
     ''' With bIsValidatedData True, this only reports whether the batch exists and changes no
     ''' controls. Otherwise it loads the batch into the form, and bBatchValidate tells whether it
     ''' was found. This path never sets the result, so it returns False, and exceptions are
-    ''' swallowed.
+    ''' reported.
     ''' </summary>
     Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef txtLocation As FMerge_TextBox, ByRef chkAll As CheckBox, ByRef sFormName As String, ByRef cboVersion As FMerge_LookUp, ByRef chkHideCOAAmt As CheckBox, ByRef chkHideVar As CheckBox, ByRef chkHideNetVar As CheckBox, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
         Dim dsCompare_Batch As DataSet
@@ -422,6 +422,7 @@ Public Class clsRptCompareVarRptBatch
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -582,7 +583,11 @@ Public Class clsRptCompareVarRptBatch
             ' rows.
             gf_ClearDatatable()
 
-            gf_InitializeExcel(strFin_CompareVer_Code, cboPeriod, strEntityC, sErrorMsg, chkHideCOAAmt, chkHideVar, chkHideNetVar)
+            If gf_InitializeExcel(strFin_CompareVer_Code, cboPeriod, strEntityC, sErrorMsg, chkHideCOAAmt, chkHideVar, chkHideNetVar) = False Then
+                excelApp.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(excelApp, excelBook)
+                Return False
+            End If
 
             strFileName = clsExtended.IsDBStrNull(dgvDetail.Rows(intRow).Cells("FileName").Value)
             If strFileName = "" Then
@@ -735,6 +740,12 @@ Public Class clsRptCompareVarRptBatch
         Catch ex As Exception
             sErrorMsg = ex.Message
 
+            Try
+                excelApp.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(excelApp, excelBook)
+            Catch
+            End Try
+
             ' A sharing violation on the target file is reported as the workbook being open. The
             ' check relies on the English wording of the system message.
             If sErrorMsg.Contains("The process cannot access the file") And sErrorMsg.Contains("because it is being used by another process") Then
@@ -749,7 +760,7 @@ Public Class clsRptCompareVarRptBatch
     ''' <summary>
     ''' Loads the report data for one entity into the shared export tables. It returns False with
     ''' sErrorMsg set when the result-set count is wrong. Any other exception also returns False,
-    ''' but without a message.
+    ''' with the exception message in sErrorMsg.
     ''' </summary>
     Private Function gf_InitializeExcel(ByRef sFin_CompareVer_Code As String, ByRef cboPeriod As FMerge_LookUp, ByRef sEntityCode As String, ByRef sErrorMsg As String, ByRef chkHideCOAAmt As CheckBox, ByRef chkHideVar As CheckBox, ByRef chkHideNetVar As CheckBox) As Boolean
         Dim paramGroupCode As Data.SqlClient.SqlParameter
@@ -1034,6 +1045,7 @@ Public Class clsRptCompareVarRptBatch
             End With
 
         Catch ex As Exception
+            sErrorMsg = ex.Message
             Return False
         End Try
     End Function
