@@ -170,6 +170,8 @@ Public Class clsRptDCFCatFormula
             End With
 
         Catch ex As Exception
+            gf_Validate = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -289,6 +291,7 @@ Public Class clsRptDCFCatFormula
             ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, ds, strReportName, strDatasetName, strRptFile, strEntity, strSubTitle))
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region
