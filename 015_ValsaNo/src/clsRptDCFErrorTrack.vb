@@ -96,6 +96,8 @@ Public Class clsRptDCFErrorTrack
             End With
 
         Catch ex As Exception
+            gf_Validate = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -199,6 +201,7 @@ Public Class clsRptDCFErrorTrack
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 #End Region
