@@ -233,6 +233,7 @@ Public Class clsRptEditCOAMappingBatch
             End With
 
         Catch ex As System.Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -449,8 +450,7 @@ Public Class clsRptEditCOAMappingBatch
                             ByRef strLocation As String, ByRef intRow As Integer, ByRef chkAllowReimport As CheckBox, _
                             ByRef sFormName As String, ByRef sErrorMsg As String, ByRef chkHideNetVar As CheckBox, ByRef chkHideVar As CheckBox) As Boolean
 
-        ' A separate Excel instance starts on entry. It is released at the overwrite exit or after
-        ' saving.
+        ' A separate Excel instance starts on entry. It is released on every exit path.
         Dim myoXL As New Microsoft.Office.Interop.Excel.Application
         Dim myWorkBook As Microsoft.Office.Interop.Excel.Workbook
         Dim lDSReportSource As DataSet
@@ -498,7 +498,12 @@ Public Class clsRptEditCOAMappingBatch
             ' workbook.
             gf_ClearDatatable()
 
-            gf_InitializeExcel(cboPeriod, sEntityCode, sErrorMsg, chkHideNetVar, chkHideVar, sFin_EditCOAMapping_Code)
+            If Not gf_InitializeExcel(cboPeriod, sEntityCode, sErrorMsg, chkHideNetVar, chkHideVar, sFin_EditCOAMapping_Code) Then
+                myoXL.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(myoXL, myWorkBook)
+                gf_ExportVarRpt = False
+                Exit Function
+            End If
 
             sFileName = clsExtended.IsDBStrNull(dgvDetail.Rows(intRow).Cells("FileName").Value)
 
@@ -689,6 +694,12 @@ Public Class clsRptEditCOAMappingBatch
             If sErrorMsg.Contains("The process cannot access the file") And sErrorMsg.Contains("because it is being used by another process") Then
                 sErrorMsg = "The process cannot access to the Excel file because it is already open"
             End If
+
+            Try
+                myoXL.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(myoXL, myWorkBook)
+            Catch
+            End Try
 
             gf_ExportVarRpt = False
 
@@ -1010,6 +1021,7 @@ Public Class clsRptEditCOAMappingBatch
             End With
 
         Catch ex As System.Exception
+            sErrorMsg = ex.Message
             gf_InitializeExcel = False
         End Try
     End Function
