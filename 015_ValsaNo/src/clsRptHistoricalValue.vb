@@ -83,6 +83,7 @@ Public Class clsRptHistoricalValue
                 clsData.ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dtReport, strReportName, strStoreProcedureforReport, strStoreReport, clsData.GroupName, ""))
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
