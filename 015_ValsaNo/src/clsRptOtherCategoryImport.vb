@@ -118,6 +118,7 @@ Public Class clsRptOtherCategoryImport
             ' "Fiscal" and "P12" give "Fiscal P12".
             clsData.ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, dtReport, strReportName, strStoreProcedureforReport, strStoreReport, strEntityName, pgTransactionYearType & " " & cboToPeriod.Text))
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
