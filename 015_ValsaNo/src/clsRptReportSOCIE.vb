@@ -286,6 +286,7 @@ Public Class clsRptReportSOCIE
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
