@@ -141,6 +141,7 @@ Public Class clsRptReportsSOCIEOCIPostingET
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
