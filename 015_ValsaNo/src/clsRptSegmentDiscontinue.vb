@@ -149,6 +149,7 @@ Public Class clsRptSegmentDiscontinue
                                         pgTransactionYearType & " " & cboToPeriod.Text))
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
