@@ -292,6 +292,7 @@ Public Class clsSOCIEMainCategory
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
             Exit Function
         End Try
 
@@ -483,6 +484,7 @@ Public Class clsSOCIEMainCategory
                                paramLoginID, _
                                IIf(sFinMainCategoryCode = "", paramFinCodeReturn, Nothing) _
                                          )
+                gf_SaveRecord = True
             End If
 
         Catch ex As Exception
