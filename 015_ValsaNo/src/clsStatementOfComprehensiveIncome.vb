@@ -109,8 +109,8 @@ Public Class clsStatementOfComprehensiveIncome
         End Try
     End Function
     ''' <summary>
-    ''' Runs the multi-period monthly or year-to-date report. Errors are caught and dropped, so a
-    ''' failed lookup or query shows no report.
+    ''' Runs the multi-period monthly or year-to-date report. Errors are caught and reported, so a
+    ''' failed lookup or query shows an error instead of a report.
     ''' </summary>
     Public Sub gf_ProcessReportMutiplePeriod(ByRef MdiMain As System.Windows.Forms.Form, ByRef Rpt_Container As MelbeTor.Rpt_Container, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef chkRemoveZero As CheckBox, ByRef chkShowDetail As CheckBox, ByRef cboLevel As DrateTix.FMerge_LookUp, ByRef rdYearToPeriod As System.Windows.Forms.RadioButton, Optional ByVal rptViewer As Microsoft.Reporting.WinForms.ReportViewer = Nothing)
         Try
@@ -181,6 +181,7 @@ Public Class clsStatementOfComprehensiveIncome
                 gclsReport.gf_ExecuteReport(True, rptViewer, dtsTemp, rptTitle, rptDatasetName, rptFileName, BranchName, rptSummary)
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -235,6 +236,7 @@ Public Class clsStatementOfComprehensiveIncome
                 gclsReport.gf_ExecuteReport(True, rptViewer, dtsTemp, rptTitle, rptDatasetName, rptFileName, BranchName, rptSummary)
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     Public Sub gf_ProcessReport(ByRef MdiMain As System.Windows.Forms.Form, ByRef Rpt_Container As MelbeTor.Rpt_Container, ByRef cboFromPeriod As DrateTix.FMerge_LookUp, ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef chkRemoveZero As CheckBox, ByRef chkShowDetail As CheckBox, ByRef cboLevel As DrateTix.FMerge_LookUp, ByRef rdYearToPeriod As System.Windows.Forms.RadioButton, Optional ByVal rptViewer As Microsoft.Reporting.WinForms.ReportViewer = Nothing)
@@ -328,6 +330,7 @@ Public Class clsStatementOfComprehensiveIncome
                 gclsReport.gf_ExecuteReport(True, rptViewer, dtsTemp, rptTitle, rptDatasetName, rptFileName, BranchName, rptSummary)
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
     ''' <summary>
@@ -387,6 +390,7 @@ Public Class clsStatementOfComprehensiveIncome
                                                                      paramRemoveZero, paramGroupOnly, paramShowAcc, paramCashFlow, paramReportType)
             clsData.ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, dtsTemp, rptTitle, rptDatasetName, rptFileName, BranchName, rptSummary))
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 End Class
