@@ -839,7 +839,7 @@ Public Class clsTrxAdvIntercoStockEntry
                                 .Cells("ProfitMargin").ErrorText = ""
                                 .Cells("UnrealProfit").ErrorText = ""
                                 .Cells("Rate").ErrorText = ""
-                                .Cells("Rate").ErrorText = ""
+                                .Cells("EntityCurrency").ErrorText = ""
 
                                 ' Negative amounts are rejected and zero is allowed, except for
                                 ' Rate, which the check further down also requires to be non-zero.
@@ -2236,8 +2236,10 @@ Public Class clsTrxAdvIntercoStockEntry
             ' period, formatted "dd MMM yyyy".
             sReportCaption = clsError.resourcesError.GetString("PLReportYearly") & " " & Format(CDate(pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")), "dd MMM yyyy")
 
-            Call gf_ExecuteExcel(rpViewer, lDSExport, sReportCaption, sDBDataset, _
-                                    sEmbeddedRptName, sExportFileName, cboEntity.Text, strPeriod, sExportPath)
+            If gf_ExecuteExcel(rpViewer, lDSExport, sReportCaption, sDBDataset, _
+                                    sEmbeddedRptName, sExportFileName, cboEntity.Text, strPeriod, sExportPath) = False Then
+                Throw New IO.IOException("The Excel file could not be written to " & sExportPath)
+            End If
             ' The rendered file's Sheet1, Sheet2 and Sheet3 are renamed Selling, Purchase and
             ' UnrealisedProfit in that order. If a sheet of that name is missing, the lookup
             ' raises and the catch below reports it.
@@ -2346,6 +2348,7 @@ Public Class clsTrxAdvIntercoStockEntry
         visitFileStream = New IO.FileStream(strFullPath, IO.FileMode.Create)
         Try
             visitFileStream.Write(PortableBytes, 0, PortableBytes.Length)
+            gf_ExecuteExcel = True
         Catch ex As Exception
             gf_ExecuteExcel = False : Exit Function
         Finally
