@@ -207,8 +207,8 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
 
     ''' <summary>
     ''' Returns True whether or not a record exists. sFinCode is set only when one is found, to the
-    ''' first row's code; otherwise it keeps what the caller passed. Errors return False without
-    ''' going through the error handler. sContraEntityCode is matched against SubGroupCode, and that
+    ''' first row's code; otherwise it keeps what the caller passed. Errors go through the error
+    ''' handler and return False. sContraEntityCode is matched against SubGroupCode, and that
     ''' filter is skipped when it is empty.
     ''' </summary>
     Private Function gf_ValidatedAdvIntercostockImport(ByRef sEntityCode As String, _
@@ -259,6 +259,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             Return False
         End Try
     End Function
