@@ -275,10 +275,14 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                             dgvDetail.Rows(iCount).Visible = True
                         End If
                     Next
+                    gf_RetrieveRecord = True
                 End If
             End If
 
         Catch ex As Exception
+
+            gclsError.gf_ErrorHandler(ex)
+            gf_RetrieveRecord = False
 
         End Try
 
