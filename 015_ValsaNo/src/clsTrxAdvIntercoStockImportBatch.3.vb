@@ -66,7 +66,12 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
             Dim dsExport As New DataSet
             Call gf_BuildExportDatatable(dsExport)
 
-            Call gf_InitializeExcel(dsExport, sExportOption, cboPeriod, sEntityCode, sErrorMsg)
+            If gf_InitializeExcel(dsExport, sExportOption, cboPeriod, sEntityCode, sErrorMsg) = False Then
+                objExcel.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(objExcel, objWorkBook)
+                gf_LoadReport = False
+                GoTo GoEXIT
+            End If
             
             strFileName = clsExtended.IsDBStrNull(dgvDetail.Rows(intRow).Cells("FileName").Value)
             If strFileName = "" Then
@@ -98,7 +103,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
             End If
 
             '' Execute report viewer
-            Call gf_ExecuteExcel(True, rptViewer, dsExport, stringReportName, rptFileName, rptDataSetName, strFileName, companyName, sPeriod, strLocation)
+            Call gf_ExecuteExcel(True, rptViewer, dsExport, stringReportName, rptDataSetName, rptFileName, strFileName, companyName, sPeriod, strLocation)
 
             ''open excel workbook
             objWorkBook = objExcel.Workbooks.Open(strLocation & "\" & strFileName & ".xls", _
@@ -377,6 +382,7 @@ GoEXIT:
             End With
 
         Catch ex As Exception
+            sErrorMsg = ex.Message
             gf_InitializeExcel = False
         End Try
 
@@ -465,6 +471,7 @@ GoEXIT:
         fs = New FileStream(FileLoc, FileMode.Create)
         Try
             fs.Write(bytes, 0, bytes.Length)
+            gf_ExecuteExcel = True
         Catch ex As Exception
             gf_ExecuteExcel = False
         Finally
