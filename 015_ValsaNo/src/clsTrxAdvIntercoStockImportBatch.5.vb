@@ -407,6 +407,14 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
 
             Return lValidate
         Catch ex As Exception
+            ' A row holding the exception message, linked to cell A1, explains the failure.
+            tblErrorLog.Rows.Add()
+            With tblErrorLog.Rows(tblErrorLog.Rows.Count - 1)
+                .Item("OriWorkSheetName") = sOrWorksheetName
+                .Item("ColumnIndex") = "A"
+                .Item("RowCode") = "0"
+                .Item("ErrorMsg") = ex.Message
+            End With
             Return False
         End Try
     End Function
