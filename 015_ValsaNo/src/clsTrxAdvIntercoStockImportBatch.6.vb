@@ -207,8 +207,15 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch : Inherits FMergeBusiness.
             End With
         Catch ex As Exception
             ' Any exception also returns False. Rows already added to tblErrorLog stay there, and
-            ' the log may hold no row that explains the failure.
+            ' a row holding the exception message, linked to cell A1, explains the failure.
             pf_ImportUnrealProfExcelValidation = False
+            tblErrorLog.Rows.Add()
+            With tblErrorLog.Rows(tblErrorLog.Rows.Count - 1)
+                .Item("OriWorkSheetName") = sOrWorksheetName
+                .Item("ColumnIndex") = "A"
+                .Item("RowCode") = "0"
+                .Item("ErrorMsg") = ex.Message
+            End With
         End Try
     End Function
 
