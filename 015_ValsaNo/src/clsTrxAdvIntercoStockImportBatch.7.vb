@@ -14,11 +14,11 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
 
 #Region "Excel Export Error logs"
     Public Function gf_ExportErrorWorkSheet(ByRef strLocation As String, ByRef tblErrorLog As DataTable, ByRef sErrorWsName As String) As Boolean
+        Dim errApp As Excel.Application = Nothing
+        Dim errWb As Excel.Workbook = Nothing
         Try
             'Launch excel application
-            Dim errApp As Excel.Application
             Dim errWs As Excel.Worksheet
-            Dim errWb As Excel.Workbook
             Dim i As Integer
             Dim sIndexTitle, sErrOrWSLink As String
             Dim k, arrContraEnt As Integer
@@ -116,7 +116,10 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
             gf_ExportErrorWorkSheet = True
 
         Catch ex As Exception
-
+            If errApp IsNot Nothing Then errApp.DisplayAlerts = False
+            Call gf_KillExcelProcess(errApp, errWb)
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_ExportErrorWorkSheet = False
         End Try
 
     End Function
