@@ -255,6 +255,8 @@ Public Class clsTrxAdvIntercoStockSubGroupExport
             If gf_InitializeExcel(strExportOption, cboPeriod, strExcludeCode, strErrorMsg) = False Then
                 gclsError.gf_ErrorHandler(IIf(Not strErrorMsg = "", strErrorMsg, "Error occur while rerieve export data"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
                 gf_ExportTemplate = False
+                objExcel.DisplayAlerts = False
+                gf_KillExcelProcess(objExcel, objExcelWB)
                 Exit Function
             End If
 
