@@ -771,6 +771,7 @@ Public Class clsTrxBatchImportTBMultiPeriod
                                      ByRef chkAutoPostEquityMV As CheckBox, _
                                      ByRef blnMainContinue As Boolean, _
                                      ByRef blnContinue As Boolean, ByRef strDirectory As String) As Boolean
+        Dim blnInTrans As Boolean = False
         Try
             Dim txtDirectoryTB As New DrateTix.FMerge_TextBox
             Dim txtAverageRateTB As New DrateTix.FMerge_NumberBox
@@ -836,6 +837,7 @@ Public Class clsTrxBatchImportTBMultiPeriod
             ' Exit Try. This keeps the clearing steps below from standing on their own without the
             ' rebuild.
             gf_BeginTrans()
+            blnInTrans = True
 
             Dim sCurrentJournalNo As String '--- Clear Exchange Reserve.--- '
             Dim sCurrentOCINo As String '--- Clear Indirect Journal OCI in the TB Import Table (GroupSegmentOCI) ---'
@@ -1108,6 +1110,8 @@ Public Class clsTrxBatchImportTBMultiPeriod
                 gf_RollbackTrans()
                 dgvDetail.Rows(intRow).Cells("Status").Value = resourcesError.GetString("TBImportForexTBInsertFailed")
                 dgvDetail.Rows(intRow).Cells("Status").Style.BackColor = Color.LightGoldenrodYellow
+                blnMainContinue = False
+                blnContinue = False
                 Exit Try
             End If
 
@@ -1330,6 +1334,9 @@ Public Class clsTrxBatchImportTBMultiPeriod
 
         Catch ex As Exception
             ' Any unexpected error shows its message in Status and clears both continue flags.
+            If blnInTrans Then
+                gf_RollbackTrans()
+            End If
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
             blnMainContinue = False
             blnContinue = False
