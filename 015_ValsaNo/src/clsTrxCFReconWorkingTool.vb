@@ -373,6 +373,9 @@ Public Class clsTrxCFReconWorkingTool
             With lDSCFReconWork
                 If .Tables.Count > 0 Then
                     dtData = .Tables(.Tables.IndexOf("dtCFReconWorkTool_Compute"))
+                Else
+                    ' Nothing retrieved yet: the grid stays empty.
+                    Exit Function
                 End If
             End With
             Dim sGroupType, sDefaultSortBy, sSortby As String
@@ -458,6 +461,7 @@ Public Class clsTrxCFReconWorkingTool
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -686,7 +690,7 @@ Public Class clsTrxCFReconWorkingTool
             sqlparamEntityCode = New SqlParameter("@EntityCode", SqlDbType.Int)
             sqlparamIsGroup = New SqlParameter("@IsGroup", SqlDbType.Bit)
             sqlparamOptionType = New SqlParameter("@OptionType", SqlDbType.Int)
-            sqlparamFinPeriod = New SqlParameter("@FinPeriod", SqlDbType.Bit)
+            sqlparamFinPeriod = New SqlParameter("@FinPeriod", SqlDbType.Int)
             sqlparamIntercoCF1 = New SqlParameter("@IntercoCF1", SqlDbType.Bit)
             sqlparamIntercoCF2 = New SqlParameter("@IntercoCF2", SqlDbType.Bit)
             sqlparamIntercoCF3 = New SqlParameter("@IntercoCF3", SqlDbType.Bit)
@@ -1003,7 +1007,8 @@ Public Class clsTrxCFReconWorkingTool
             End With
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_Validate = False
         End Try
     End Function
 
@@ -2027,6 +2032,7 @@ Public Class clsTrxCFReconWorkingTool
                 Exit Sub
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
