@@ -449,7 +449,7 @@ Public Class clsTrxCFSubGroupAcqDisp
                         If IsDBStrNull(datRow.Cells("CDSubCat").Tag) <> "" Or _
                             IsDBStrNull(datRow.Cells("AccCode").Tag) <> "" Or _
                             IsDBStrNull(datRow.Cells("AccDesc").Tag) <> "" Or _
-                            IsDBNumberNull(datRow.Cells("Amount").Tag) <> 0 Then
+                            IsDBNumberNull(datRow.Cells("Amount").Value) <> 0 Then
 
                             If IsDBStrNull(datRow.Cells("AccCode").Tag) = "" Then
                                 datRow.Cells("AccCode").ErrorText = resourcesError.GetString("TrxJournalAccCode")
@@ -599,7 +599,7 @@ Public Class clsTrxCFSubGroupAcqDisp
                         If IsDBStrNull(dgvRow.Cells("CDSubCat").Tag) <> "" Or _
                            IsDBStrNull(dgvRow.Cells("AccCode").Tag) <> "" Or _
                            IsDBStrNull(dgvRow.Cells("AccDesc").Tag) <> "" Or _
-                           IsDBNumberNull(dgvRow.Cells("Amount").Tag) <> 0 Then
+                           IsDBNumberNull(dgvRow.Cells("Amount").Value) <> 0 Then
                             intItem += 1
                         End If
                         dgvRow = Nothing
