@@ -637,6 +637,8 @@ Public Class clsTrxCFSubGroupAcqDispImportBatch
     End Function
 
     Public Function gf_ImportCFSubGroupInfoTrans(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp, ByRef strDirectory As String, ByRef intRow As Integer, ByRef chkAllowReimport As System.Windows.Forms.CheckBox, ByRef sFormName As String) As Boolean
+        Dim xlApp As Microsoft.Office.Interop.Excel.ApplicationClass = Nothing
+        Dim xlWorkBook As Microsoft.Office.Interop.Excel.Workbook = Nothing
         Try
             Dim tblError As DataTable
 
@@ -708,9 +710,9 @@ Public Class clsTrxCFSubGroupAcqDispImportBatch
 
             iCount = 0
             ' A name without ".xls" gets ".xls" appended: "Sub01" becomes "Sub01.xls".
-            ' "Sub01.xlsx" already contains ".xls" and is left unchanged. The match is
-            ' case-sensitive.
-            iCount = ltxtFilePath.Text.IndexOf(".xls")
+            ' "Sub01.xlsx" already contains ".xls" and is left unchanged. The match ignores
+            ' case, so "Sub01.XLS" is left unchanged too.
+            iCount = ltxtFilePath.Text.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iCount = -1 Then
                 ltxtFilePath.Text = ltxtFilePath.Text & ".xls"
@@ -726,11 +728,10 @@ Public Class clsTrxCFSubGroupAcqDispImportBatch
             bWSDisp = False
             bWSGain = False
 
-            Dim xlApp As New Microsoft.Office.Interop.Excel.ApplicationClass
+            xlApp = New Microsoft.Office.Interop.Excel.ApplicationClass
             ' Stops this hidden Excel instance from answering requests meant for other workbooks,
             ' such as a user opening a file while the import runs.
             xlApp.IgnoreRemoteRequests = True
-            Dim xlWorkBook As Microsoft.Office.Interop.Excel.Workbook
             Dim xlWorkSheet As Microsoft.Office.Interop.Excel.Worksheet
 
             xlWorkBook = xlApp.Workbooks.Open(ltxtFilePath.Text)
@@ -785,6 +786,7 @@ Public Class clsTrxCFSubGroupAcqDispImportBatch
             Call pclsAutomationCOA.gf_DeleteErrorWs(xlApp, xlWorkBook, xlWorkSheet, ltxtFilePath.Text, strErrorWsNme)
 
             Call clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
+            xlApp = Nothing
 
             dgvDetail.Rows(intRow).Cells("Status").Value = "Retrieve import CF Sub-group Info Acq/Disp transaction"
             dgvDetail.Rows(intRow).Cells("Progress").Value += 10
@@ -1012,6 +1014,7 @@ Public Class clsTrxCFSubGroupAcqDispImportBatch
 
         Catch ex As Exception
             ' Any unexpected error ends this row's import with the exception text shown in Status.
+            If xlApp IsNot Nothing Then clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
             gf_ImportCFSubGroupInfoTrans = False
         End Try
@@ -1568,7 +1571,7 @@ Public Class clsTrxCFSubGroupAcqDispImportBatch
             End If
 
             '3 (isi kosong : Fin_CF_SubGroup_Info_Code + Transaction type code + Transaction type)
-            If dtblCashFlowSubgroupInfoDisp.Rows.Count > 0 Then
+            If dtblCashFlowSubgroupEXDisp.Rows.Count > 0 Then
                 Dim drowNew As DataRow = dtblCashFlowSubGroupInfoMain.NewRow
                 drowNew.Item("Fin_CF_SubGroup_Info_Code") = ""
                 drowNew.Item("TransactionType") = "3"
