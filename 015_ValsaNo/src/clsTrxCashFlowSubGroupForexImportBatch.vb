@@ -567,7 +567,8 @@ Public Class clsTrxCashFlowSubGroupForexImportBatch
                 Next
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
@@ -583,6 +584,8 @@ Public Class clsTrxCashFlowSubGroupForexImportBatch
         Dim tblForexCFSubGroupMIAcqDispOther As DataTable
         Dim tblForexCFSubGroupMIAcqDispEX As DataTable
         Dim ws As Microsoft.Office.Interop.Excel.Worksheet = Nothing
+        Dim ExcelObj As Microsoft.Office.Interop.Excel.Application = Nothing
+        Dim oWBk As Microsoft.Office.Interop.Excel.Workbook = Nothing
 
         Try
             Dim txtFileName As New DrateTix.FMerge_TextBox
@@ -594,8 +597,6 @@ Public Class clsTrxCashFlowSubGroupForexImportBatch
             Dim strEntity As String
 
             Dim intVal As Integer = 0
-            Dim ExcelObj As Microsoft.Office.Interop.Excel.Application
-            Dim oWBk As Microsoft.Office.Interop.Excel.Workbook
             Dim sSubCatFound As Boolean = False
             Dim sNCIAcqOtherFound As Boolean = False
             Dim sNCIAcqEXFound As Boolean = False
@@ -638,8 +639,8 @@ Public Class clsTrxCashFlowSubGroupForexImportBatch
 
             intVal = 0
             ' ".xls" is appended only when the path does not contain it. A name ending in ".xlsx"
-            ' already contains ".xls" and is left as it is.
-            intVal = txtFileName.Text.IndexOf(".xls")
+            ' already contains ".xls" and is left as it is. Case is ignored, so ".XLS" is kept too.
+            intVal = txtFileName.Text.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             'file open in user end need to close before import
             If intVal = -1 Then txtFileName.Text = txtFileName.Text & ".xls"
@@ -706,6 +707,7 @@ Public Class clsTrxCashFlowSubGroupForexImportBatch
             pclsAutomationCOA.gf_DeleteErrorWs(ExcelObj, oWBk, ws, txtFileName.Text, strErrorWsNme)
             'close excel connection
             clsExtended.gf_KillExcelProcess(ExcelObj, oWBk)
+            ExcelObj = Nothing
 
             'Begin actual import processing. Insert into database
             dgvDetail.Rows(intRow).Cells("Status").Value = "Retrieve import CF Sub-group Forex & CF Sub-Group NCI/Acq/Disp transaction"
@@ -1024,6 +1026,7 @@ Public Class clsTrxCashFlowSubGroupForexImportBatch
             ' Any exception ends this file with its message in the Status cell. Other selected
             ' rows are handled by separate calls.
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
+            If Not ExcelObj Is Nothing Then clsExtended.gf_KillExcelProcess(ExcelObj, oWBk)
             Return False
         End Try
     End Function
