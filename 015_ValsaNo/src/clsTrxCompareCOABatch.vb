@@ -448,7 +448,7 @@ Public Class clsTrxCompareCOABatch
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -461,6 +461,8 @@ Public Class clsTrxCompareCOABatch
     Public Function gf_ImportCompareCOA(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef strDirectory As String, ByRef intRow As Integer, _
         ByRef chkAllowReimport As CheckBox, ByRef sFormName As String, ByRef cboVersion As DrateTix.FMerge_LookUp) As Boolean
 
+        Dim excelApp As Microsoft.Office.Interop.Excel.Application = Nothing
+        Dim excelbook As Microsoft.Office.Interop.Excel.Workbook = Nothing
         Try
             With dgvDetail.Rows(intRow)
                 ' An unticked row exits before the return value is set, so it returns False and
@@ -472,8 +474,6 @@ Public Class clsTrxCompareCOABatch
 
             gf_ImportCompareCOA = True
 
-            Dim excelApp As Microsoft.Office.Interop.Excel.Application
-            Dim excelbook As Microsoft.Office.Interop.Excel.Workbook
             Dim excelSheet As Microsoft.Office.Interop.Excel.Worksheet
 
             Dim lCOAData As New DataSet
@@ -507,9 +507,9 @@ Public Class clsTrxCompareCOABatch
 
             'Validate Excel workbook extension
             iRow = 0
-            ' IndexOf is case-sensitive and matches anywhere in the name. "Map" becomes "Map.xls"
-            ' and "Map.xlsx" is kept as it is, but "MAP.XLS" also gets ".xls" appended.
-            iRow = tFileName.Text.IndexOf(".xls")
+            ' IndexOf ignores case and matches anywhere in the name. "Map" becomes "Map.xls",
+            ' while "Map.xlsx" and "MAP.XLS" are kept as they are.
+            iRow = tFileName.Text.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iRow = -1 Then tFileName.Text = tFileName.Text & ".xls"
 
             If clsExtended.gf_ValidateExcelFileIsOpen(tFileName.Text, strErrorMsg) = False Then
@@ -556,6 +556,7 @@ Public Class clsTrxCompareCOABatch
             'Delete Error Worksheet
             pclsAutomationCOA.gf_DeleteErrorWs(excelApp, excelbook, excelSheet, tFileName.Text, strErrorWsNme)
             clsExtended.gf_KillExcelProcess(excelApp, excelbook)
+            excelApp = Nothing
 
             dgvDetail.Rows(intRow).Cells("Status").Value = "Retrieve Comparison COA Mapping transaction"
             dgvDetail.Rows(intRow).Cells("Progress").Value = dgvDetail.Rows(intRow).Cells("Progress").Value + 10
@@ -615,8 +616,8 @@ Public Class clsTrxCompareCOABatch
             ' The log is emptied so that the second pass reports only its own errors.
             lErrorLog.Rows.Clear()
 
-            ' A fresh DataSet is passed in. If the COA query fails it stays without tables, and
-            ' every mapped row then fails the account lookup.
+            ' A fresh DataSet is passed in. If the COA query fails, the error is raised to the
+            ' handler below and the row's Status shows it.
             dsCOA = New DataSet
             'Validate Excel Table value 
             Call gf_RetrieveCOA(dsCOA)
@@ -709,6 +710,7 @@ Public Class clsTrxCompareCOABatch
             dgvDetail.Rows(intRow).Cells("Status").Style.BackColor = Color.LimeGreen
 
         Catch ex As Exception
+            If excelApp IsNot Nothing Then clsExtended.gf_KillExcelProcess(excelApp, excelbook)
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
             gf_ImportCompareCOA = False
         End Try
@@ -1025,6 +1027,7 @@ Public Class clsTrxCompareCOABatch
             dsCOA = clsConnection.gf_ExecuteDataset(strSQL)
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -1315,6 +1318,9 @@ Public Class clsTrxCompareCOABatch
 
             'Retrieve export data
             If gf_InitializeExcel(strVerCode, strEntityCode, sErrorMsg) = False Then
+                Excel.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(Excel, Workbook)
+                gf_ExportTemplate = False
                 Exit Function
             End If
 
