@@ -157,6 +157,7 @@ Public Class clsTrxCompareDeleteBatch
                     ' load would stay attached to this lookup.
                     .WhereClause = ""
                     .OrderBy = ""
+                    .ReturnValue = "FiscalYear"
 
                 ElseIf pTransactionYearType = "Quarter" Then
 
@@ -178,6 +179,7 @@ Public Class clsTrxCompareDeleteBatch
                     ' BY, so the separate clause properties are emptied.
                     .WhereClause = ""
                     .OrderBy = ""
+                    .ReturnValue = "Fin_Quater_Code"
 
                 Else
                     ' In the Else branch the lookup shows every period of the chosen year within
@@ -185,13 +187,12 @@ Public Class clsTrxCompareDeleteBatch
                     .SetQuerry = "SELECT Fin_Period_Code, FiscalPeriod FROM M_Period WITH (NOLOCK) "
                     .WhereClause = "WHERE GroupCode = '" & clsData.GroupId & "' AND Fin_Year_Code ='" & strFin_Year_Code & "'"
                     .OrderBy = "ORDER BY StartDate"
+                    .ReturnValue = "FiscalPeriod"
                 End If
-                ' FiscalPeriod is set as the return column in every branch.
-                .ReturnValue = "FiscalPeriod"
 
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
