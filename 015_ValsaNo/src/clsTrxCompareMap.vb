@@ -118,7 +118,7 @@ Public Class clsTrxCompareMap
             ErrorProvider.Clear()
 
             If txtCode.Text.Trim = "" Then
-                ErrorProvider.SetError(cboTBCode, clsError.resourcesError.GetString("DefineData"))
+                ErrorProvider.SetError(txtCode, clsError.resourcesError.GetString("DefineData"))
                 gf_Validate = False
                 Exit Function
             End If
