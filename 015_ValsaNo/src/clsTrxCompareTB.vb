@@ -109,15 +109,15 @@ Public Class clsTrxCompareTB
                 drNewRow.Item("AccSource") = Trim(txtCode.Text)
                 drNewRow.Item("Description") = Trim(txtDescription.Text)
                 ' The sign picks the column. Zero or more goes to Debit, and a negative amount is
-                ' made positive and goes to Credit. False is passed as the digits argument, that
-                ' is 0, so values are rounded to whole units. Under en-US, -1234.4 gives Debit "0"
-                ' and Credit "1,234".
+                ' made positive and goes to Credit. The digits argument is left out, so the
+                ' regional setting gives the decimal places. Under en-US, -1234.4 gives Debit "0"
+                ' and Credit "1,234.40".
                 If CDbl(IsDBNumberNull(txtAmount.Text)) >= 0 Then
-                    drNewRow.Item("Debit") = FormatNumber(IsDBNumberNull(txtAmount.Text), False)
+                    drNewRow.Item("Debit") = FormatNumber(IsDBNumberNull(txtAmount.Text))
                     drNewRow.Item("Credit") = "0"
                 Else
                     drNewRow.Item("Debit") = "0"
-                    drNewRow.Item("Credit") = FormatNumber((IsDBNumberNull(txtAmount.Text) * -1), False)
+                    drNewRow.Item("Credit") = FormatNumber((IsDBNumberNull(txtAmount.Text) * -1))
                 End If
 
                 .Rows.Add(drNewRow)
