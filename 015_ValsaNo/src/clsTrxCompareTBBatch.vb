@@ -477,6 +477,7 @@ Public Class clsTrxCompareTBBatch
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 #End Region
@@ -593,6 +594,7 @@ Public Class clsTrxCompareTBBatch
             ' Excel is closed here, before the file is read again through gf_ExcelConnection and
             ' before the error sheet may be written back into it.
             clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
+            xlApp = Nothing
 
             dgvDetail.Rows(intRow).Cells("Status").Value = "Retrieve Comparison TB Data transaction"
             dgvDetail.Rows(intRow).Cells("Progress").Value = dgvDetail.Rows(intRow).Cells("Progress").Value + 10
@@ -736,6 +738,9 @@ Public Class clsTrxCompareTBBatch
         Catch ecp As Exception
             ' The status shows the exception text, but the cell colour is left unchanged.
             dgvDetail.Rows(intRow).Cells("Status").Value = ecp.Message.ToString
+            If Not xlApp Is Nothing Then
+                clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
+            End If
             gf_ImportCompareTBTrans = False
             Exit Function
         End Try
@@ -1372,7 +1377,15 @@ Public Class clsTrxCompareTBBatch
 
             gf_ClearDatatable()
 
-            gf_InitializeExcel(sFin_CompareVer_Code, cboPeriod, sEntityCode, sErrorMsg)
+            If Not gf_InitializeExcel(sFin_CompareVer_Code, cboPeriod, sEntityCode, sErrorMsg) Then
+                If sErrorMsg = "" Then
+                    sErrorMsg = "Error occur while rerieve export data"
+                End If
+                xlApp.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             strFileName = clsExtended.IsDBStrNull(dgvDetail.Rows(intRow).Cells("FileName").Value)
             strEntityCodeShortDesc = ""
