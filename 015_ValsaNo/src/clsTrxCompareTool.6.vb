@@ -95,8 +95,8 @@ Partial Public Class clsTrxCompareTool
                 dtblAccountDetailSort = dvAccountDetail.ToTable("")
 
                 With dtblAccountDetailSort
+                    dgvAccountDetail.Rows.Clear()
                     If .Rows.Count > 0 Then
-                        dgvAccountDetail.Rows.Clear()
                         ' All grid rows are added in one call, then filled by index, so grid row i
                         ' matches sorted row i.
                         dgvAccountDetail.Rows.Add(.Rows.Count)
@@ -363,7 +363,7 @@ Partial Public Class clsTrxCompareTool
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
