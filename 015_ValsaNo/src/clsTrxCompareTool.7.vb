@@ -14,8 +14,8 @@ Partial Public Class clsTrxCompareTool
     'L3-L4 DGV row edit
     Public Sub gs_L2DGV_RowEdit(ByRef dgvL2 As FMerge_DataGridViewEntry, ByRef iRowIndex As Integer, ByRef dtblL4 As DataTable, ByRef dtblL3 As DataTable, _
                                 ByRef dtblL2 As DataTable, ByRef dtblJr As DataTable)
-        ' An exception stops the remaining updates without any report. Rows changed before the
-        ' failure keep their new values.
+        ' An exception stops the remaining updates and is passed to the shared handler. Rows
+        ' changed before the failure keep their new values.
         Try
             Dim i As Integer
             Dim j As Integer
@@ -95,7 +95,7 @@ Partial Public Class clsTrxCompareTool
             End If
             dtbl = Nothing
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -155,7 +155,7 @@ Partial Public Class clsTrxCompareTool
             ' rollup sums the level-three ExpAmt values and would otherwise use the old amount.
             gs_DTBLL2_RowEdit(dtblL2, strLevel2, dtblL3, dtblJr)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -191,7 +191,7 @@ Partial Public Class clsTrxCompareTool
                 gs_DTBLL2_RowEdit(dtblL2, strLevel2, dtblL3, dtblJr)
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -316,9 +316,9 @@ Partial Public Class clsTrxCompareTool
                 .OrderBy = "ORDER BY ParameterID"
                 .ReturnValue = "Description"
             End With
+            gf_IntializecboSubCat = True
         Catch ex As Exception
-            ' Unlike the row edit methods, errors here go to the shared handler instead of being
-            ' dropped.
+            ' Errors here go to the shared handler, as in the row edit methods.
             gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
