@@ -13,7 +13,7 @@ Partial Public Class clsTrxCompareTool
     ''' Fills the grid with one row per account for the selected level-4 filter. With no category
     ''' chosen it lists every mapping row plus the trial-balance accounts that have no mapping row.
     ''' With a category chosen it keeps only accounts inside that category's code ranges. Nothing
-    ''' happens while the level-4 filter is blank, and any error is swallowed.
+    ''' happens while the level-4 filter is blank, and any error is reported.
     ''' </summary>
     Public Sub gs_InitializeDGVSingleL4(ByRef cboFilterLevel4 As FMerge_LookUp, ByRef cboMainCat As FMerge_LookUp, ByRef cboSubCat As FMerge_LookUp, ByRef dtblMapping As DataTable, ByRef cboEntity As FMerge_LookUp, ByRef dtblTB As DataTable, ByRef dgvSingleL4 As FMerge_DataGridViewEntry)
         Dim dtblClone As DataTable
@@ -39,7 +39,7 @@ Partial Public Class clsTrxCompareTool
                 End With
 
                 ' A sub-category with no main category matches neither branch below. The table
-                ' then stays empty and the grid keeps its previous rows.
+                ' then stays empty and the grid is cleared.
                 If cboMainCat.Text.Trim = "" And cboSubCat.Text.Trim = "" Then
                     With dtblMapping
                         If .Rows.Count > 0 Then
@@ -155,12 +155,12 @@ Partial Public Class clsTrxCompareTool
                 dtblClone = DV.ToTable("")
 
                 With dtblClone
-                    If .Rows.Count > 0 Then
-                        Try
-                            dgvSingleL4.Rows.Clear()   '1st time is OK, second time onwards will report ERROR !! 
-                        Catch ex As Exception
+                    Try
+                        dgvSingleL4.Rows.Clear()   '1st time is OK, second time onwards will report ERROR !! 
+                    Catch ex As Exception
 
-                        End Try
+                    End Try
+                    If .Rows.Count > 0 Then
 
                         ' Creates exactly as many empty rows as the table has, so the loop below
                         ' can write cells by index from 0. This relies on the grid being empty
@@ -190,6 +190,7 @@ Partial Public Class clsTrxCompareTool
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         Finally
 
         End Try
@@ -404,6 +405,7 @@ Partial Public Class clsTrxCompareTool
             txtSingleL4Adj.Text = clsExtended.FormatNumber(dblL4TotalAdjAmt, False)
             txtSingleL4NetVar.Text = clsExtended.FormatNumber(dblL4NetVar, False)
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
@@ -411,7 +413,7 @@ Partial Public Class clsTrxCompareTool
     ''' <summary>
     ''' Recomputes one L4 row's adjustment from the journal table, then refreshes the parents bottom
     ''' up, L3 then L2. Adj is rebuilt from zero on each call, so repeated edits do not accumulate.
-    ''' Errors are swallowed.
+    ''' Errors are reported.
     ''' </summary>
     Public Sub gs_SingleL4_AmtEdit(ByRef sFin_COA_Code As String, ByRef dtblL4 As DataTable, ByRef dtblL3 As DataTable, ByRef dtblL2 As DataTable, ByRef dtblJr As DataTable)
         Dim iCounter As Integer
@@ -486,7 +488,7 @@ Partial Public Class clsTrxCompareTool
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 End Class
