@@ -78,14 +78,16 @@ Partial Public Class clsTrxDataExtractExportConsol
                                 lLastColNum = pclsAutomationCOA.gf_FindLastColumn(applExcel, lWbExport, lWsExport, sSheetName)
                                 ' lColName now holds the export's last column, not the target's.
                                 lColName = pclsAutomationCOA.GetExcelColumnName(lLastColNum)
-                                lWsExport.Range("A1", lColName & lLastRowNum).Copy
+                                If lLastRowNum <> 0 And lLastColNum <> 0 Then
+                                    lWsExport.Range("A1", lColName & lLastRowNum).Copy
 
-                                lWb.Activate()
-                                lWsSource.Activate()
-                                ' Worksheet.Paste with no destination pastes at the current
-                                ' selection, so A1 must be selected on the active sheet first.
-                                lWsSource.Cells(1, 1).Select()
-                                lWsSource.Paste()
+                                    lWb.Activate()
+                                    lWsSource.Activate()
+                                    ' Worksheet.Paste with no destination pastes at the current
+                                    ' selection, so A1 must be selected on the active sheet first.
+                                    lWsSource.Cells(1, 1).Select()
+                                    lWsSource.Paste()
+                                End If
 
                                 ' The pasted header row arrives merged. It has to be unmerged
                                 ' before each caption can be written to its own cell. Format 5200
@@ -319,10 +321,9 @@ Partial Public Class clsTrxDataExtractExportConsol
             blnContinue = False
             applExcel.DisplayAlerts = False
             FMergeBusiness.clsExtended.gf_KillExcelProcess(applExcel, lWbExport)
-            appl.Calculation = Excel.XlCalculation.xlCalculationAutomatic
-            ' The target is saved even after a failure, so whatever steps completed, including the
-            ' clear, are kept in the file.
-            lWb.Save()
+            ' The target is not saved after a failure, so the file keeps its previous contents
+            ' even if the clear had already run.
+            If lWb IsNot Nothing Then lWb.Saved = True
             appl.DisplayAlerts = False
             FMergeBusiness.clsExtended.gf_KillExcelProcess(appl, lWb)
         End Try
