@@ -37,6 +37,9 @@ Partial Public Class clsTrxDataExtractExportConsol : Inherits FMergeBusiness.cls
         ' Declared outside the Try so the Catch can build the path of the intermediate file and
         ' delete it.
         Dim strFolderPath As String = ""
+        ' Declared outside the Try so the Catch can close a started Excel instance.
+        Dim oExcelApp As Excel.Application = Nothing
+        Dim oExcelBook As Excel.Workbook = Nothing
 
         Try
             ' Assume success. Every failure path sets False before exiting.
@@ -158,11 +161,11 @@ Partial Public Class clsTrxDataExtractExportConsol : Inherits FMergeBusiness.cls
             lblPercentage.Text = "2%"
             Application.DoEvents()
 
-            Dim oExcelApp As Excel.Application = New Excel.Application
+            oExcelApp = New Excel.Application
             ' Keeps other Excel requests from being routed into this automation instance while it
             ' runs.
             oExcelApp.IgnoreRemoteRequests = True
-            Dim oExcelBook As Excel.Workbook = oExcelApp.Workbooks.Open(excelFileName)
+            oExcelBook = oExcelApp.Workbooks.Open(excelFileName)
 
             ' ##### Start Validate Excel Template By Worksheet Name #####
             Dim iCount As Integer
@@ -227,6 +230,7 @@ Partial Public Class clsTrxDataExtractExportConsol : Inherits FMergeBusiness.cls
             ' ##### End Validate Excel Template By Worksheet Name #####
 
             gf_KillExcelProcess(oExcelApp, oExcelBook)
+            oExcelApp = Nothing
             ProgressBar.Increment(8)
             Application.DoEvents()
             lblPercentage.Text = "10%"
@@ -335,6 +339,10 @@ Partial Public Class clsTrxDataExtractExportConsol : Inherits FMergeBusiness.cls
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+            If oExcelApp IsNot Nothing Then
+                oExcelApp.DisplayAlerts = False
+                gf_KillExcelProcess(oExcelApp, oExcelBook)
+            End If
             ' The same cleanup on any exception, so a later run with the same fixed name does not
             ' find an old file.
             If IO.File.Exists(strFolderPath & "\" & strFileName & ".xls") Then
