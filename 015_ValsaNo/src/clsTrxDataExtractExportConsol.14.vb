@@ -70,27 +70,29 @@ Partial Public Class clsTrxDataExtractExportConsol : Inherits FMergeBusiness.cls
                                     intLastRow = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oWkBk, oWkShtExp, sDescription)
                                     intLastColumn = pclsAutomationCOA.gf_FindLastColumn(oExcelApp, oWkBk, oWkShtExp, sDescription)
                                     strLastColumn = pclsAutomationCOA.GetExcelColumnName(intLastColumn)
+                                    oWkSht = oWkBkExport.Sheets(sDescription)
                                     ' A zero row or column would produce an address such as "A0",
                                     ' which Excel rejects, so the clear is skipped.
                                     If (intLastRow <> 0) And (intLastColumn <> 0) Then
                                         oWkShtExp.Range("A1", strLastColumn & intLastRow).Clear()
                                     End If
 
-                                    oWkSht = oWkBkExport.Sheets(sDescription)
                                     intLastRow = pclsAutomationCOA.gf_FindLastRow(oExcelAppExport, oWkBkExport, oWkSht, sDescription)
                                     intLastColumn = pclsAutomationCOA.gf_FindLastColumn(oExcelAppExport, oWkBkExport, oWkSht, sDescription)
                                     strLastColumnExport = pclsAutomationCOA.GetExcelColumnName(intLastColumn)
                                     ' Copy uses the clipboard because the two workbooks sit in
                                     ' separate Excel instances.
-                                    oWkSht.Range("A1", strLastColumnExport & intLastRow).Copy()
+                                    If intLastRow <> 0 And intLastColumn <> 0 Then
+                                        oWkSht.Range("A1", strLastColumnExport & intLastRow).Copy()
 
-                                    ' Worksheet.Paste with no destination writes at the selection
-                                    ' on the active sheet, so the target workbook, sheet and A1
-                                    ' are made active first.
-                                    oWkBk.Activate()
-                                    oWkShtExp.Activate()
-                                    oWkShtExp.Cells(1, 1).Select()
-                                    oWkShtExp.Paste()
+                                        ' Worksheet.Paste with no destination writes at the selection
+                                        ' on the active sheet, so the target workbook, sheet and A1
+                                        ' are made active first.
+                                        oWkBk.Activate()
+                                        oWkShtExp.Activate()
+                                        oWkShtExp.Cells(1, 1).Select()
+                                        oWkShtExp.Paste()
+                                    End If
 
                                     Select Case sFormat
                                         Case "2120", "2130", "2220", "2225", "2228", "2250", "2255", "2259", "2270", "2276", "2278", "2320", "2330", "2360", "2160", "2170"
@@ -176,10 +178,12 @@ Partial Public Class clsTrxDataExtractExportConsol : Inherits FMergeBusiness.cls
 
             oExcelAppExport.DisplayAlerts = False
             gf_KillExcelProcess(oExcelAppExport, oWkBkExport)
-            oExcelApp.Calculation = excel.XlCalculation.xlCalculationAutomatic
+            If oWkBk IsNot Nothing Then
+                oExcelApp.Calculation = excel.XlCalculation.xlCalculationAutomatic
 
-            'Save the workbook and remove all processes
-            oWkBk.Save()
+                'Save the workbook and remove all processes
+                oWkBk.Save()
+            End If
 
             oExcelApp.DisplayAlerts = False
             gf_KillExcelProcess(oExcelApp, oWkBk)
