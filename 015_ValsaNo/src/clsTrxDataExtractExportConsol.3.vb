@@ -134,7 +134,7 @@ Partial Public Class clsTrxDataExtractExportConsol
                     Return False
                 End If
 
-                If strB1EType = "2" And strR2EType = "2" Then
+                If strB2EType = "1" And strR2EType = "2" Then
                     ErrorProvider.SetError(CType(cboRptGrpEntity2, Control), resourcesError.GetString("RptGrpEntity2MustGroup"))
                     Return False
                 End If
@@ -177,8 +177,8 @@ Partial Public Class clsTrxDataExtractExportConsol
         Dim strNavPath As String
         Dim bRptEntity1Group, bRptEntity2Group As Boolean
         Dim aFileDt As FileStream
-        Dim myExcel As Excel.Application
-        Dim MyBook As Excel.Workbook
+        Dim myExcel As Excel.Application = Nothing
+        Dim MyBook As Excel.Workbook = Nothing
         Dim MySheet As Excel.Worksheet
         Dim MySheets As Excel.Sheets
         Dim sDesc As String
@@ -328,6 +328,7 @@ Partial Public Class clsTrxDataExtractExportConsol
 
             ' Excel is released here, before the update step works on the same file.
             gf_KillExcelProcess(myExcel, MyBook)
+            myExcel = Nothing
 
             ProgressBar.Increment(8)
             Application.DoEvents()
@@ -425,6 +426,10 @@ Partial Public Class clsTrxDataExtractExportConsol
             Application.DoEvents()
         Catch ex
             gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+            If myExcel IsNot Nothing Then
+                myExcel.DisplayAlerts = False
+                gf_KillExcelProcess(myExcel, MyBook)
+            End If
             If File.Exists(strExportFilePath & "\" & strExportFileName & ".xls") Then
                 File.Delete(strExportFilePath & "\" & strExportFileName & ".xls")
             End If
