@@ -72,6 +72,7 @@ Partial Public Class clsTrxDataExtractExportConsol
                                     xlWS = xlWB.Sheets.Item(strSheetName)
                                     xlWS.Visible = Microsoft.Office.Interop.Excel.XlSheetVisibility.xlSheetVisible
 
+                                    xlWSExt1 = xlBook.Sheets(strSheetName)
                                     iLastRow = pclsAutomationCOA.gf_FindLastRow(xlApp, xlWB, xlWS, strSheetName)
                                     iLastCol = pclsAutomationCOA.gf_FindLastColumn(xlApp, xlWB, xlWS, strSheetName)
                                     strRangeEndCol = pclsAutomationCOA.GetExcelColumnName(iLastCol)
@@ -82,22 +83,23 @@ Partial Public Class clsTrxDataExtractExportConsol
                                         xlWS.Range("A1", strRangeEndCol & CStr(iLastRow)).Clear()
                                     End If
 
-                                    xlWSExt1 = xlBook.Sheets(strSheetName)
                                     iRow2 = pclsAutomationCOA.gf_FindLastRow(xlAppExt1, xlBook, xlWSExt1, strSheetName)
                                     iCol2 = pclsAutomationCOA.gf_FindLastColumn(xlAppExt1, xlBook, xlWSExt1, strSheetName)
                                     strRangeEndCol1 = pclsAutomationCOA.GetExcelColumnName(iCol2)
 
-                                    ' The copy goes through the clipboard because the export
-                                    ' workbook is open in a separate Excel instance.
-                                    xlWSExt1.Range("A1", strRangeEndCol1 & CStr(iRow2)).Copy()
+                                    If iRow2 <> 0 And iCol2 <> 0 Then
+                                        ' The copy goes through the clipboard because the export
+                                        ' workbook is open in a separate Excel instance.
+                                        xlWSExt1.Range("A1", strRangeEndCol1 & CStr(iRow2)).Copy()
 
-                                    ' Worksheet.Paste with no destination pastes at the current
-                                    ' selection on the active sheet. The target workbook and sheet
-                                    ' must therefore be activated and A1 selected before pasting.
-                                    xlWB.Activate()
-                                    xlWS.Activate()
-                                    xlWS.Cells(1, 1).Select()
-                                    xlWS.Paste()
+                                        ' Worksheet.Paste with no destination pastes at the current
+                                        ' selection on the active sheet. The target workbook and sheet
+                                        ' must therefore be activated and A1 selected before pasting.
+                                        xlWB.Activate()
+                                        xlWS.Activate()
+                                        xlWS.Cells(1, 1).Select()
+                                        xlWS.Paste()
+                                    End If
 
                                     Select Case strDataFormat
 
@@ -277,6 +279,8 @@ Partial Public Class clsTrxDataExtractExportConsol
 
             clsExtended.gf_KillExcelProcess(xlApp, xlWB)
 
+            gf_UpdateWorkSheet = True
+
         Catch ex As Exception
             MsgBox(ex.Message)
             ' The failure is reported through blnContinue.
@@ -286,7 +290,7 @@ Partial Public Class clsTrxDataExtractExportConsol
 
             clsExtended.gf_KillExcelProcess(xlAppExt1, xlBook)
 
-            xlApp.Calculation = Microsoft.Office.Interop.Excel.XlCalculation.xlCalculationAutomatic
+            If xlWB IsNot Nothing Then xlApp.Calculation = Microsoft.Office.Interop.Excel.XlCalculation.xlCalculationAutomatic
             ' Sheets already refreshed before the error are saved as well. xlWB is Nothing when
             ' opening the target workbook itself failed.
             If xlWB IsNot Nothing Then xlWB.Save()
