@@ -235,6 +235,7 @@ Partial Public Class clsTrxDataExtractExportConsol
                 workbook.Save()
             End If
             clsExtended.gf_KillExcelProcess(xlApp, workbook)
+            xlApp = Nothing
             ProgressBar.Increment(8)
             System.Windows.Forms.Application.DoEvents()
             lblPercentage.Text = "10%"
@@ -314,6 +315,11 @@ Partial Public Class clsTrxDataExtractExportConsol
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex.Message, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Hand, True)
             bReturnSuccess = False
+            ' Close the hidden Excel instance if it is still open, without saving.
+            If xlApp IsNot Nothing Then
+                xlApp.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(xlApp, workbook)
+            End If
         End Try
 
 ' Every failure path jumps here with bReturnSuccess already set to False.
