@@ -36,9 +36,9 @@ Partial Public Class clsTrxDataExtractExportConsol
             iROCount = dgvSetup.Rows.Count
 
             ' Dividing 45 by the row count spreads 45 percentage points over the rows. With 10
-            ' rows, 4.5 rounds to even, giving 4 per row. With no rows, CInt of the infinite
-            ' result throws, so the Catch returns False.
-            iStep = CInt(Math.Round(45 / iROCount, 0))
+            ' rows, 4.5 rounds to even, giving 4 per row. With no rows, the step stays 0 and
+            ' nothing is processed.
+            If iROCount > 0 Then iStep = CInt(Math.Round(45 / iROCount, 0))
             With dgvSetup
                 If .Rows.Count > 0 Then
 
@@ -116,7 +116,10 @@ Partial Public Class clsTrxDataExtractExportConsol
                 End If
             End With
         Catch ex As Exception
-            ' Any exception returns False without a message or file cleanup.
+            ' Any exception is reported and stops the caller, which reads only blnContinue. No
+            ' file cleanup is done.
+            gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+            blnContinue = False
             gf_ProcessRptUpdateWorkSheetSegment = False
         End Try
     End Function
