@@ -632,7 +632,7 @@ Partial Public Class clsTrxEditCOAMapping
                             End If
                         End If
 
-                        If CDate(sEffectPeriodCode) > CDate(sEffPeriodEnd) Then
+                        If CDate(sEffectPeriodCode) > CDate(sEffQYEnd) Then
                             sMessage = "Effective quarter must equal or greater than acquisition quarter"
                             ErrorProvider.SetError(cboEffectivePeriod, sMessage)
 
@@ -686,8 +686,8 @@ Partial Public Class clsTrxEditCOAMapping
 
                     End If
                     ' Equal dates pass. Only an acquisition bound that ends after the effective
-                    ' period is rejected.
-                    If CDate(sEffectPeriodCode) > CDate(sEffPeriodEnd) Then
+                    ' period's quarter is rejected.
+                    If CDate(sEffectPeriodCode) > CDate(sEffQYEnd) Then
                         sMessage = "Effective quarter must equal or greater than " _
                                     & sAcqType & " acquisition quarter (Financial Year " _
                                     & sAcqFY & " Quarter " _
