@@ -338,6 +338,7 @@ Partial Public Class clsTrxEditCOAMapping
                     Next
                 End If
             End With
+            gf_InitializeDGVMapping = True
         Catch ex As Exception
             Call gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -377,6 +378,7 @@ Partial Public Class clsTrxEditCOAMapping
                     Next
                 End If
             End With
+            gf_InitializeDGVL2 = True
         Catch ex As Exception
             Call gclsError.gf_ErrorHandler(ex, True)
         End Try
