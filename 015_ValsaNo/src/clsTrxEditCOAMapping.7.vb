@@ -59,6 +59,8 @@ Partial Public Class clsTrxEditCOAMapping
                             objRow("AccSource") = .Rows(ii)("AccSource")
                             objRow("AccSouceDesc") = .Rows(ii)("AccSouceDesc")
                             objRow("Fin_COA_Code") = .Rows(ii)("Fin_COA_Code")
+                            sFin_LevelThree = ""
+                            sFin_LevelTwo = ""
 
                             '------Fin_COA_LevelThree_Code
                             If dtblL4.Rows.Count > 0 Then
@@ -159,9 +161,9 @@ Partial Public Class clsTrxEditCOAMapping
                 dview.Sort = "AccSource"
                 dtblAccountDetailGroupBy = dview.ToTable
                 With dtblAccountDetailGroupBy
-                    ' When no line passes the filter, the grid keeps the rows it already had.
+                    ' The grid is cleared first, so it is left empty when no line passes the filter.
+                    dgvAccountDetail.Rows.Clear()
                     If .Rows.Count > 0 Then
-                        dgvAccountDetail.Rows.Clear()
                         ' Adds that many blank rows in one call, which are then filled by index in
                         ' the same order as the sorted table.
                         dgvAccountDetail.Rows.Add(.Rows.Count)
@@ -246,6 +248,7 @@ Partial Public Class clsTrxEditCOAMapping
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 #End Region
@@ -413,6 +416,7 @@ Partial Public Class clsTrxEditCOAMapping
 
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 #End Region
