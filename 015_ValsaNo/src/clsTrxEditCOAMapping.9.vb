@@ -349,8 +349,8 @@ Partial Public Class clsTrxEditCOAMapping
     End Function
 
     ''' <summary>
-    ''' Saves the system amount for each COA code. An exception returns False without calling the
-    ''' error handler; the caller still rolls back.
+    ''' Saves the system amount for each COA code. An exception is reported and returns False;
+    ''' the caller still rolls back.
     ''' </summary>
     Private Function pf_SaveSysAmt(ByRef sFinCode As String, ByRef dtblSysAmt As DataTable) As Boolean
 
@@ -384,6 +384,7 @@ Partial Public Class clsTrxEditCOAMapping
             End With
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex)
             pf_SaveSysAmt = False
         End Try
 
