@@ -499,8 +499,7 @@ Public Class clsTrxEffectiveCOA
             Dim IsCOAWithSegment As SqlParameter
             Dim strSQL As String
 
-            ' This is set before the call so that on failure the caller gets an empty DataSet
-            ' with no tables. Errors are swallowed here, and callers check Tables.Count.
+            ' Errors are passed on to the caller.
             lDataSet = New DataSet
 
             GroupCodeParameter = New SqlParameter("@GroupCode", SqlDbType.Int)
@@ -517,7 +516,7 @@ Public Class clsTrxEffectiveCOA
                                                            New SqlParameter() {GroupCodeParameter, _
                                            EntityCodeparameter, Fin_Period_CodeParameter, IsCOAWithSegment})
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
@@ -816,6 +815,7 @@ Public Class clsTrxEffectiveCOA
                 Catch ex As Exception
                     FMergeBusiness.clsExtended.gf_KillExcelProcess(objExcelApp, objMWBook)
                     FMergeBusiness.clsExtended.gf_KillExcelProcess(objExcelAppSegment, objSecMWBook)
+                    Throw
                 End Try
 
             End If
