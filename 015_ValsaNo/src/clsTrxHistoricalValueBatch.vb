@@ -344,6 +344,7 @@ Public Class clsTrxHistoricalValueBatch
                     .Rows(iCntRows).Cells("Status").Value = ""
                     .Rows(iCntRows).Cells("Progress").Value = 0
                     .Rows(iCntRows).Cells("Status").Style.BackColor = Color.White
+                    .Rows(iCntRows).Cells("GroupingPlan").ErrorText = ""
 
                 Next
             End With
@@ -457,7 +458,7 @@ Public Class clsTrxHistoricalValueBatch
 
                 strStoredProcedure = "Finproc_Trx_HistoricalValueBatch_DefaultInsert"
 
-                SQLParamAggregateCode.Value = txtAggregateCode.Text.Replace("'", "''")
+                SQLParamAggregateCode.Value = txtAggregateCode.Text
 
                 With dgvDetail
                     If .Rows.Count > 0 Then
@@ -619,7 +620,7 @@ Public Class clsTrxHistoricalValueBatch
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Function
@@ -793,9 +794,14 @@ Public Class clsTrxHistoricalValueBatch
                                 ' Movement_HistoricalValue_Process. It is committed before the
                                 ' journal is built, so a later journal error does not undo the
                                 ' process run or its audit entry.
-                                dsResult = clsConnection.gf_ExecuteStoredProcedureDataSet(True, CommandType.StoredProcedure, strStoredProcedure, SQLParamGroupCode, _
-                                                            SQLParamEntityCode, SQLParamPeriodCode, SQLParamHistoricalValuePlan, _
-                                                            SQLParamIsReport)
+                                Try
+                                    dsResult = clsConnection.gf_ExecuteStoredProcedureDataSet(True, CommandType.StoredProcedure, strStoredProcedure, SQLParamGroupCode, _
+                                                                SQLParamEntityCode, SQLParamPeriodCode, SQLParamHistoricalValuePlan, _
+                                                                SQLParamIsReport)
+                                Catch
+                                    clsConnection.gf_RollbackTrans()
+                                    Throw
+                                End Try
                                 'commit transaction
                                 clsConnection.gf_CommitTrans()
 
@@ -815,7 +821,11 @@ Public Class clsTrxHistoricalValueBatch
                                         ' rows, so without this step one entity's lines would be
                                         ' added to the previous entity's.
                                         pclsWProcessOBTB.gf_WizardAcqInitialize(dgResult, Nothing, Nothing, Nothing, 0, "", "")
-                                        gf_GenerateDataGridView(dgResult, dsResult)
+                                        strErrorMsg = ""
+                                        If Not gf_GenerateDataGridView(dgResult, dsResult) Then
+                                            dgResult.Rows.Clear()
+                                            strErrorMsg = "The journal lines could not be generated."
+                                        End If
 
                                         Trx_HistoricalValue_Batch.BringToFront()
                                         .Rows(iRow).Cells("Status").Value = "Processing..."
@@ -946,11 +956,12 @@ Public Class clsTrxHistoricalValueBatch
                             "INNER JOIN M_HistoricalValueSetup B WITH (NOLOCK) ON " & _
                             "     B.Fin_HistoricalValueCode = A.Fin_HistoricalValueCode" & _
                              " WHERE GroupCode = '" & GroupId & "' AND EntityCode = '" & strEntity & "' " & _
-                            "      AND Fin_Period_Code <= '" & strPeriod & "'"
+                            "      AND Fin_Period_Code <= '" & strPeriod & "'" & _
+                            "      AND A.Fin_HistoricalValuePlanCode = @PlanCode"
 
             End If
 
-            dsResult = clsConnection.gf_ExecuteDataset(strQuerry)
+            dsResult = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.Text, strQuerry, New SqlParameter("@PlanCode", IsDBStrNull(dgvDetail.Rows(iRow).Cells("GroupingPlan").Tag)))
 
             With dsResult
                 If .Tables.Count > 0 Then
@@ -1141,7 +1152,7 @@ Public Class clsTrxHistoricalValueBatch
             End If
 
         Catch ex As Exception
-
+            strBatchErrorStatus = ex.Message
         End Try
 
 
