@@ -211,7 +211,7 @@ Public Class Trx_InterCoDiv_Batch
                                             With pclsTrxInterCoDivBatch
                                                 ' The same strPeriodEntry and strEntryDesc variables
                                                 ' are handed to gf_LoadWizardResult further down.
-                                                .gf_ReversePrevJournal_SupportSchedule(cboGroup, cboAgrEntity, dtpTemp, strAggregateCode, cboPeriod, "", strPeriodEntry, True, strEntryDesc)
+                                                blnSuccess = .gf_ReversePrevJournal_SupportSchedule(cboGroup, cboAgrEntity, dtpTemp, strAggregateCode, cboPeriod, "", strPeriodEntry, True, strEntryDesc)
                                             End With
 
                                             Call Me.StatusProgress(strRow, "")
@@ -219,7 +219,9 @@ Public Class Trx_InterCoDiv_Batch
                                             ' On failure the row keeps its message, blnSuccess
                                             ' blocks the remaining steps for this row, and the
                                             ' loop moves on to the next selected row.
-                                            If pclsTrxInterCoDivBatch.gf_RetrieveBatchData(dgResult, strBatchCode, cboPeriod, txtTotalCredit, txtTotalDebit) = False Then
+                                            If blnSuccess = False Then
+                                                Call Me.StatusProgress(strRow, "The previous journal could not be checked.")
+                                            ElseIf pclsTrxInterCoDivBatch.gf_RetrieveBatchData(dgResult, strBatchCode, cboPeriod, txtTotalCredit, txtTotalDebit) = False Then
                                                 Call Me.StatusProgress(strRow, FMergeBusiness.clsError.resourcesError.GetString("RetrieveAmoscheduleFail"))
                                                 blnSuccess = False
                                                 Me.Activate()

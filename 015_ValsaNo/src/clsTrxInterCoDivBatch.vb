@@ -423,7 +423,7 @@ Public Class clsTrxInterCoDivBatch
                 End If
             End If
         Catch oException
-
+            gf_ReversePrevJournal_SupportSchedule = False
         End Try
     End Function
 
