@@ -106,7 +106,7 @@ Public Class clsTrxIntercoOffsetEntry
                 .Columns(0).HeaderText = "Account Code"
                 .Columns(0).Name = "AccCode"
                 .Columns(0).Tag = "Fin_COA_Code"
-                .Columns(0).Width = Len(.Columns(0).HeaderText) * 210
+                .Columns(0).Width = Len(.Columns(0).HeaderText) * 21
 
                 .Columns.Insert(1, New DrateTix.FMerge_DataGridViewEntry.LookupColumn)
                 .Columns(1).HeaderText = "Account Desc"
