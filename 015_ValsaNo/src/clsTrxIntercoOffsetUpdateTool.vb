@@ -433,6 +433,7 @@ Public Class clsTrxIntercoOffsetUpdateTool
                 dgvDetail.Rows(intRow).Cells("Status").Value = "Completed"
                 dgvDetail.Rows(intRow).Cells("Progress").Value = 100
                 dgvDetail.Rows(intRow).Cells("Status").Style.BackColor = Color.LimeGreen
+                gf_UpdateIntercoOffSetTrans = True
             Else
                 If intRecordCount > 0 Then
 
@@ -471,6 +472,7 @@ Public Class clsTrxIntercoOffsetUpdateTool
                     dgvDetail.Rows(intRow).Cells("Status").Value = "Completed"
                     dgvDetail.Rows(intRow).Cells("Progress").Value = 100
                     dgvDetail.Rows(intRow).Cells("Status").Style.BackColor = Color.LimeGreen
+                    gf_UpdateIntercoOffSetTrans = True
                 Else
                     ' No header and no forex rows: nothing is audited, and the row is reported as
                     ' not requiring forex.
