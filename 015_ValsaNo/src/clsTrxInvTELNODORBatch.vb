@@ -243,6 +243,8 @@ Public Class clsTrxInvTELNODORBatch
             lblPeriod.Text = pgTransactionYearType
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
 
     End Function
@@ -470,6 +472,8 @@ Public Class clsTrxInvTELNODORBatch
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
