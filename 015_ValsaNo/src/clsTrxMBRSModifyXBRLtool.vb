@@ -67,13 +67,13 @@ Public Class clsTrxMBRSModifyXBRLtool
             colFileNameValue = txtDefaultLoc.Text.Trim
 
             Dim ds As New DataSet
-            Dim fs As New FileStream(colFileNameValue, FileMode.Open)
-            Dim readerSettings As New XmlReaderSettings()
-            readerSettings.DtdProcessing = DtdProcessing.Ignore
-            readerSettings.XmlResolver = Nothing
-            ds.ReadXml(XmlReader.Create(fs, readerSettings))
+            Using fs As New FileStream(colFileNameValue, FileMode.Open)
+                Dim readerSettings As New XmlReaderSettings()
+                readerSettings.DtdProcessing = DtdProcessing.Ignore
+                readerSettings.XmlResolver = Nothing
+                ds.ReadXml(XmlReader.Create(fs, readerSettings))
 
-            fs.Close()
+            End Using
 
             dt1 = New DataTable()
             dt2 = New DataTable()
