@@ -33,6 +33,7 @@ Public Class clsRptHistoricalValue
     Public Sub gf_ProcessReport(ByRef MdiMain As System.Windows.Forms.Form, ByRef Rpt_Container As MelbeTor.Rpt_Container, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp)
         Dim dtResult As New DataSet
         Dim dtReport As New DataSet
+        Dim bInTrans As Boolean = False
         Try
             Dim sqlParameterGroupName As New SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
             Dim sqlParameterEntityCode As New SqlClient.SqlParameter("@EntityCode", SqlDbType.Int)
@@ -67,9 +68,11 @@ Public Class clsRptHistoricalValue
                             ' Each entity runs in its own transaction, which is committed before
                             ' the next row is processed.
                             clsConnection.gf_BeginTrans()
+                            bInTrans = True
                             dtResult = clsConnection.gf_ExecuteStoredProcedureDataSet(True, CommandType.StoredProcedure, strStoreProcedureName, sqlParameterGroupName, sqlParameterEntityCode, sqlParameterFinPeriodCode, sqlParameterGroupingPlan, sqlParameterIsReport)
 
                             clsConnection.gf_CommitTrans()
+                            bInTrans = False
                             ' Merge copies the rows into dtReport, so clearing dtResult afterwards
                             ' leaves the collected report data intact.
                             dtReport.Merge(dtResult)
@@ -83,6 +86,7 @@ Public Class clsRptHistoricalValue
                 clsData.ShowForm(gclsReport.gf_ExecuteReport(Rpt_Container, dtReport, strReportName, strStoreProcedureforReport, strStoreReport, clsData.GroupName, ""))
             End If
         Catch ex As Exception
+            If bInTrans Then clsConnection.gf_RollbackTrans()
             gclsError.gf_ErrorHandler(ex)
         End Try
 

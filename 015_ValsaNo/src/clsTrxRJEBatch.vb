@@ -831,6 +831,8 @@ Public Class clsTrxRJEBatch
             'end added
 
         Catch ex As Exception
+            Call gclsError.gf_ErrorHandler(ex, True)
+            gf_RetrieveRecord = False
         End Try
     End Function
 
@@ -903,6 +905,7 @@ Public Class clsTrxRJEBatch
         Dim sPeriodWithName As String
         Dim sYearType As String
         Dim sYearTypeNoAdjustment As String
+        Dim bInTrans As Boolean = False
 
         Try
             gf_ProcessData = True
@@ -1003,6 +1006,7 @@ Public Class clsTrxRJEBatch
 
                             ' Call Stored Procedure
                             gf_BeginTrans()
+                            bInTrans = True
 
                             sYear = ""
                             sPeriodWithName = ""
@@ -1020,6 +1024,7 @@ Public Class clsTrxRJEBatch
                                             spPeriod_Code, spGrpJrAlllocateSegment, spEntityJrAlllocateSegment, spFin_RJE_Setup_Group_Code, spAggregateCode2)
 
                             gf_CommitTrans()
+                            bInTrans = False
 
                             'dsPreviousJournalResult can return 0 row or 1 row data
                             If dsPreviousJournalResult.Tables.Count > 0 Then
@@ -1117,6 +1122,7 @@ Public Class clsTrxRJEBatch
 
             End With 'With dgvDetails
         Catch ex As Exception
+            If bInTrans Then gf_RollbackTrans()
             gf_ProcessData = False
             Call gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -1247,6 +1253,8 @@ Public Class clsTrxRJEBatch
                 End If 'If Not (myFormType Is Nothing) Then
             End If
         Catch ex As Exception
+            strBatchErrorStatus = ex.Message
+            gf_GenerateJournal = False
         End Try
     End Function
 

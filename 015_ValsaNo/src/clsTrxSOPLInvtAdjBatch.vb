@@ -862,6 +862,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
         Dim strPeriodCode As String
         Dim ndblTotalDebit As Double
         Dim ndblTotalCredit As Double
+        Dim bInTrans As Boolean = False
 
         Try
             gf_ProcessData = True
@@ -970,6 +971,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
                                 ' procedure. It is committed before the result grid and journal
                                 ' are built, so journal generation for this row runs outside it.
                                 clsConnection.gf_BeginTrans()
+                                bInTrans = True
 
                                 ' Commit Log
                                 strFinYear = ""
@@ -1007,6 +1009,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
 
 
                                 clsConnection.gf_CommitTrans()
+                                bInTrans = False
 
                                 ' Two empty cases get different messages. No result rows means no
                                 ' adjustment entry was generated. Rows whose debit and credit both
@@ -1096,6 +1099,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
             End With
         Catch ex As Exception
             ' An exception stops the loop, so the remaining rows stay unprocessed.
+            If bInTrans Then clsConnection.gf_RollbackTrans()
             gf_ProcessData = False
             Call gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -1295,8 +1299,8 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
     ''' Runs only when the result grid has rows. It looks up the previous journal for the same unit,
     ''' aggregate code and period, then loads the Trx_SOPLInvtAdj form from ValsaNo.dll by
     ''' reflection. gf_LoadRJEResult posts the journal and gf_LoadWizardResultBatch returns the
-    ''' error text. Any exception is swallowed and leaves strBatchErrorStatus unchanged, so the
-    ''' caller then sees no error text for the row.
+    ''' error text. Any exception puts its message in strBatchErrorStatus, so the caller shows it
+    ''' on the row.
     ''' </summary>
     Public Function gf_GenerateJournal(ByRef dgResult As FMerge_DataGridViewEntry, _
                                        ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
@@ -1342,7 +1346,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
                         frmMatchingEntity.StartPosition = FormStartPosition.CenterScreen
                         ' CallByName binds late, so these arguments must stay in the exact order
                         ' and count of gf_LoadRJEResult's parameters. A mismatch only fails at run
-                        ' time, and the Catch below hides that failure.
+                        ' time, and the Catch below reports it on the row.
                         CallByName(frmMatchingEntity, "gf_LoadRJEResult", CallType.Method, _
                                    dgResult, cboEntity, cboGroup, _
                                    dtpPeriod, txtAggregateCode.Text, _
@@ -1356,7 +1360,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
                 End If
             End With
         Catch ex As Exception
-            ' Do Nothing
+            strBatchErrorStatus = ex.Message
         End Try
     End Function
 

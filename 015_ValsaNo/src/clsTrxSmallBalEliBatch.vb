@@ -831,6 +831,7 @@ Terminate:
         Dim strRJEAggregateRemark, strGenerateJournalRemark As String
         Dim strGroupCode, strTransactionYearType As String
         Dim numTotalConsoDebit, numTotalConsoCredit As Double
+        Dim bInTrans As Boolean = False
 
         Try
             gf_ProcessData = True
@@ -928,6 +929,7 @@ Terminate:
                             ' generated or removed, and rows already processed stay committed if a
                             ' later row fails.
                             clsConnection.gf_BeginTrans()
+                            bInTrans = True
                             sFinancialYear = "" : sPeriod = ""
                             FMergeBusiness.clsExtended.gs_RetrieveFinancialYearNPeriod(strPeriodCode, sFinancialYear, sPeriod)
                             ' If the audit entry fails, the function exits from inside the loop.
@@ -945,6 +947,7 @@ Terminate:
                                     , MaxThresholdSqlParameter, GrpJrAlllocateSegmentSqlParameter _
                                     , EntityJrAlllocateSegmentSqlParameter, AggregateCode2SqlParameter, DefaultPostingAccSqlParameter)
                             clsConnection.gf_CommitTrans()
+                            bInTrans = False
 
                             If lDataset.Tables.Count > 0 Then
                                 If lDataset.Tables(0).Rows.Count > 0 Then
@@ -1062,6 +1065,7 @@ Terminate:
                 End If
             End With
         Catch ex As Exception
+            If bInTrans Then clsConnection.gf_RollbackTrans()
             gf_ProcessData = False
             gclsError.gf_ErrorHandler(ex, True)
         End Try
