@@ -615,6 +615,7 @@ Public Class clsTrxRJESpecifyBalBatch
 
             If gf_InitializeExcel(dsExport, strEntityCode, blnEntityIsGroup, cboPeriod, sErrorMsg) = False Then
                 gf_LoadReport = False
+                gf_KillExcelProcess(xlApp, xlExcelBook)
                 Exit Function
             End If
 
@@ -904,6 +905,7 @@ Public Class clsTrxRJESpecifyBalBatch
                 End If
             End With
         Catch ex As Exception
+            sErrorMsg = ex.Message
             gf_InitializeExcel = False
         End Try
 
@@ -946,10 +948,10 @@ Public Class clsTrxRJESpecifyBalBatch
                                            , ByRef numAddCloRate As DrateTix.FMerge_NumberBox, ByRef numAddCloCode As DrateTix.FMerge_TextBox, ByRef numAddCloDesc As DrateTix.FMerge_TextBox _
                                         , ByRef chkDoNotValidateSpecifyBal As CheckBox _
                                         ) As Boolean
+        Dim xlApp As Excel.Application = Nothing
+        Dim xlWorkbook As Excel.Workbook = Nothing
         Try
 
-            Dim xlApp As Excel.Application
-            Dim xlWorkbook As Excel.Workbook
             Dim xlWorksheet As Excel.Worksheet
 
 
@@ -1082,6 +1084,7 @@ Public Class clsTrxRJESpecifyBalBatch
             ' Interop Excel is closed before the sheets are read through gf_ExcelConnection and
             ' before any error sheet is written back.
             gf_KillExcelProcess(xlApp, xlWorkbook)
+            xlApp = Nothing
 
             dgvDetail.Rows(intRow).Cells("Status").Value = "Retrieve import RJE Specified Balance transaction"
             dgvDetail.Rows(intRow).Cells("Progress").Value += 10
@@ -1294,6 +1297,9 @@ Public Class clsTrxRJESpecifyBalBatch
         Catch ex As Exception
             ' Progress is reset only on an unexpected error. Other failure paths leave the partial
             ' progress and a status message.
+            If Not xlApp Is Nothing Then
+                gf_KillExcelProcess(xlApp, xlWorkbook)
+            End If
             dgvDetail.Rows(intRow).Cells("Progress").Value = 0
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
             gf_ImportRJESpecifyBal = False
