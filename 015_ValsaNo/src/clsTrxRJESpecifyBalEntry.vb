@@ -1120,7 +1120,7 @@ Public Class clsTrxRJESpecifyBalEntry
     End Function
 
     ''' <summary>
-    ''' Fills a grid from the first table of the dataset. Errors are swallowed, which can leave the
+    ''' Fills a grid from the first table of the dataset. Errors are reported, but can leave the
     ''' grid partly filled.
     ''' </summary>
     Private Sub gs_RetrieveRecord_SpecifyBalDGV(ByRef lDataSet As DataSet, _
@@ -1156,10 +1156,10 @@ Public Class clsTrxRJESpecifyBalEntry
                                     iRow.Cells("Amount").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Item("Amount")), False)
                                     If blnIsEntityLevel = True Then
                                         iRow.Cells("Rate").Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(.Item("ExchangeRate"))
-                                        iRow.Cells("ManualRate").Value = .Item("ManualRate")
+                                        iRow.Cells("ManualRate").Value = Not IsDBNull(.Item("ManualRate")) AndAlso CBool(.Item("ManualRate"))
                                         ' Rate is editable only for manual-rate rows. Otherwise it
                                         ' keeps the read-only beige style of the column default.
-                                        If .Item("ManualRate") = False Then
+                                        If CBool(iRow.Cells("ManualRate").Value) = False Then
                                             iRow.Cells("Rate").Style.BackColor = Color.Beige
                                             iRow.Cells("Rate").ReadOnly = True
                                         Else
@@ -1167,7 +1167,7 @@ Public Class clsTrxRJESpecifyBalEntry
                                             iRow.Cells("Rate").ReadOnly = False
                                         End If
 
-                                        iRow.Cells("LocalAmount").Value = clsExtended.FormatNumber(.Item("LocalAmount"), False)
+                                        iRow.Cells("LocalAmount").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Item("LocalAmount")), False)
                                         iRow.Cells("LocalAmount").Style.BackColor = Color.Beige
                                         iRow.Cells("LocalAmount").ReadOnly = True
                                     End If
@@ -1179,7 +1179,7 @@ Public Class clsTrxRJESpecifyBalEntry
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
