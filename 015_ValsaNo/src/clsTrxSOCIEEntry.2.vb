@@ -277,9 +277,10 @@ Partial Public Class clsTrxSOCIEEntry
                 .Columns.Item(5).Name = "Posting"
             End With
 
+            gf_IntializeForm = True
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Function
