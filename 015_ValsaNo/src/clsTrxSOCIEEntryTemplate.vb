@@ -604,6 +604,7 @@ Public Class clsTrxSOCIEEntryTemplate
                         .Rows(i).Cells("SOCIESub").ErrorText = ""
                         .Rows(i).Cells("DrCOA").ErrorText = ""
                         .Rows(i).Cells("CrCOA").ErrorText = ""
+                        .Rows(i).Cells("Amount").ErrorText = ""
 
                         If IsDBStrNull(.Rows(i).Cells("SOCIEMain").Tag) <> "" Then
                             If IsDBStrNull(.Rows(i).Cells("SOCIESub").Value) = "" Then
