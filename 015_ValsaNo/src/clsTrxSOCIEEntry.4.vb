@@ -514,7 +514,7 @@ Partial Public Class clsTrxSOCIEEntry
             End With
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
