@@ -321,7 +321,7 @@ Partial Public Class clsTrxSOCIEEntry
             ' The success message is shown only after every cell has been copied.
             gclsError.gf_ErrorHandler("PostSuccess", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
