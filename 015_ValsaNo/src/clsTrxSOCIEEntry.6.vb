@@ -130,7 +130,7 @@ Partial Public Class clsTrxSOCIEEntry
                 gclsError.gf_ErrorHandler("PostPartialZeroNo", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -187,7 +187,7 @@ Partial Public Class clsTrxSOCIEEntry
             ' to whole units.
             txtNumberBox.Text = FormatNumber(IsDBNumberNull(txtNumberBox.Text), False)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
