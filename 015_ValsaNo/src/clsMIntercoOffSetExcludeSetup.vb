@@ -488,6 +488,7 @@ Public Class clsMIntercoOffSetExcludeSetup
 
             'Commit the transaction process.
             clsConnection.gf_CommitTrans()
+            gf_SaveRecord = True
 
             Exit Function
         Catch ex As Exception
@@ -966,6 +967,7 @@ Public Class clsMIntercoOffSetExcludeSetup
             ' The grid is emptied here, and only dtCOAExcludeTemp keeps the combined list.
             dgCOAExclude.Rows.Clear()
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
