@@ -591,6 +591,7 @@ Public Class clsRptCompareRptBatch : Inherits clsData
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -812,7 +813,8 @@ Public Class clsRptCompareRptBatch : Inherits clsData
 
     ''' <summary>
     ''' Builds the workbook for the entity on row intRow of dgvDetail. Returns False with sErrorMsg
-    ''' set when the file already exists and re-import is not ticked, or when any step throws.
+    ''' set when the report data cannot be retrieved, when the file already exists and re-import is
+    ''' not ticked, or when any step throws.
     ''' </summary>
     Public Function gf_ExportVarRpt(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry _
                                     , ByRef cboPeriod As DrateTix.FMerge_LookUp _
@@ -853,7 +855,11 @@ Public Class clsRptCompareRptBatch : Inherits clsData
             ' name.
             Call gf_ClearDatatable()
             'Initialize Excel sheet
-            Call gf_InitializeExcel(cboPeriod, strEntityCode, sErrorMsg, chkHideCOAAmt, chkHideVar, chkHideNetVar, dgvVersion)
+            If gf_InitializeExcel(cboPeriod, strEntityCode, sErrorMsg, chkHideCOAAmt, chkHideVar, chkHideNetVar, dgvVersion) = False Then
+                xlApp.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(xlApp, xlWorkBk)
+                Return False
+            End If
 
             strFileName = clsExtended.IsDBStrNull(dgvDetail.Rows(intRow).Cells("FileName").Value)
             If strFileName = "" Then
@@ -1009,6 +1015,12 @@ Public Class clsRptCompareRptBatch : Inherits clsData
         Catch ex As Exception
             sErrorMsg = ex.Message
 
+            Try
+                xlApp.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(xlApp, xlWorkBk)
+            Catch
+            End Try
+
             ' A message is replaced with the shorter text only when it contains both phrases. Any
             ' other exception text is returned as it is.
             If sErrorMsg.Contains("The process cannot access the file") And sErrorMsg.Contains("because it is being used by another process") Then
@@ -1022,7 +1034,7 @@ Public Class clsRptCompareRptBatch : Inherits clsData
     ''' <summary>
     ''' Runs the multi-version comparison for one entity, the chosen period and the ticked versions,
     ''' then copies its ten result sets into the export tables. Returns False with sErrorMsg set
-    ''' when the result set count is wrong, and False without a message on any other error.
+    ''' when the result set count is wrong, and False with the exception message on any other error.
     ''' </summary>
     Private Function gf_InitializeExcel(ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                         ByRef sEntityCode As String,
@@ -1256,7 +1268,7 @@ Public Class clsRptCompareRptBatch : Inherits clsData
                             For intCnt = 0 To .Rows.Count - 1
                                 drL4Dic = dtD.NewRow
                                 drL4Dic("Fin_CompareVer_Code") = .Rows(intCnt)("Fin_CompareVer_Code")
-                                drL4Dic("SubCategoryCode") = .Rows(intCnt)("SubCategoryCode")
+                                drL4Dic("VersionCode") = .Rows(intCnt)("VersionCode")
                                 drL4Dic("VersionDesc") = .Rows(intCnt)("VersionDesc")
                                 drL4Dic("Fin_SubCategoryCode") = .Rows(intCnt)("Fin_SubCategoryCode")
                                 drL4Dic("SubCategoryCode") = .Rows(intCnt)("SubCategoryCode")
@@ -1370,6 +1382,7 @@ Public Class clsRptCompareRptBatch : Inherits clsData
                 End If
             End With
         Catch ex As Exception
+            sErrorMsg = ex.Message
             Return False
         End Try
     End Function
