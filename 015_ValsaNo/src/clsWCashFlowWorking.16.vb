@@ -329,6 +329,7 @@ Partial Public Class clsWCashFlowWorking
                    sSelectionText, rptTitle))
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 

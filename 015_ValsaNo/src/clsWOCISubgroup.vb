@@ -683,7 +683,7 @@ Public Class clsWOCISubgroup
 
     ''' <summary>
     ''' Runs the listing report for the ticked journals only. Nothing is shown when no row is ticked
-    ''' or the procedure returns no tables, and errors are swallowed.
+    ''' or the procedure returns no tables, and an error is reported.
     ''' </summary>
     Public Sub gf_ProcessReport(ByRef ErrorProvider As Windows.Forms.ErrorProvider, ByRef Rpt_Container As MelbeTor.Rpt_Container, _
                                  ByRef dgJournal As DrateTix.FMerge_DataGridViewEntry, ByRef cboEntity As DrateTix.FMerge_LookUp)
@@ -723,7 +723,7 @@ Public Class clsWOCISubgroup
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
