@@ -288,7 +288,7 @@ Public Class clsTrxEntity
             If sInvestingCompanyCode = "" Then gf_Validate = False : Exit Try
 
             iCountValidated = 0
-            gf_Validate(sInvestingCompanyCode, iCountValidated)
+            If gf_Validate(sInvestingCompanyCode, iCountValidated) = False Then Return False
 
             ' Any count above zero blocks the delete and shows the "LevelThreeFour" message.
             If iCountValidated > 0 Then

@@ -500,7 +500,7 @@ UnHappyEnding:
             End If
 
             iCount = 0
-            gf_Validate(sFinCode, iCount)
+            If gf_Validate(sFinCode, iCount) = False Then Return False
             ' Any positive count from the procedure blocks the delete and shows the LevelThreeFour
             ' message.
             If iCount > 0 Then

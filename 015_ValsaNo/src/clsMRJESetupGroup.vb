@@ -318,7 +318,7 @@ Public Class clsMRJESetupGroup
             End If
 
             'Delete Validated From Group That Are Belong to Such Template in Transactions
-            gf_Validate(sFinCode, iCountValidated)
+            If gf_Validate(sFinCode, iCountValidated) = False Then Return False
             ' A count above 0 from the procedure blocks the delete and shows the LevelThreeFour
             ' message.
             If iCountValidated > 0 Then

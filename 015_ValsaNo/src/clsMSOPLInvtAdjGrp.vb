@@ -868,9 +868,7 @@ Public Class clsMSOPLInvtAdjGrp
             End If
 
             iCount = 0
-            ' Only iCount decides the outcome here. The inner call's return value is not checked,
-            ' and iCount stays 0 if that call fails.
-            gf_Validate(sFinCode, iCount)
+            If gf_Validate(sFinCode, iCount) = False Then Return False
             ' Any count above zero from the validation procedure blocks the action with the
             ' LevelThreeFour message.
             If iCount > 0 Then

@@ -485,7 +485,7 @@ Public Class clsSOCIESubCategory
 
             ' The count comes back through the ByRef argument, and any count above zero blocks the
             ' delete or edit.
-            gf_Validate(sFinSubCategoryCode, iCount)
+            If gf_Validate(sFinSubCategoryCode, iCount) = False Then Return False
 
             If iCount > 0 Then
                 gclsError.gf_ErrorHandler("LevelThreeFour", MessageBoxButtons.OK, MessageBoxIcon.Hand, False)

@@ -1507,8 +1507,7 @@ Public Class clsTrxSOCIEEntryTemplate
 
             iCountValidated = 0
 
-            ' Only the count is examined here; the Boolean result of this call is not used.
-            gf_Validate(sFinTemplateCode, iCountValidated)
+            If gf_Validate(sFinTemplateCode, iCountValidated) = False Then Return False
 
             If iCountValidated > 0 Then
                 gclsError.gf_ErrorHandler("LevelThreeFour", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
