@@ -467,6 +467,7 @@ EndWithDV:
             ' The audit entry is written inside the save transaction, before the main table is
             ' changed.
             If clsExtended.gf_AuditTrialInsert(sFormName, , , , sParam_SubCategoryCode.Value, , , , , , , , , strDetails, sType) = False Then
+                clsConnection.gf_RollbackTrans()
                 gf_SaveRecord = False
                 GoTo EndWithST
             End If
@@ -571,6 +572,7 @@ EndWithST:
                 strOldValue = gf_RetrieveExistingCode(sFinSubCategoryCode)
 
                 If clsExtended.gf_AuditTrialInsert(sFormName, , , , strOldValue, , , , , , , , , , "Delete") = False Then
+                    clsConnection.gf_RollbackTrans()
                     gf_DeleteRecord = False
                     GoTo EndWithDL
                 End If

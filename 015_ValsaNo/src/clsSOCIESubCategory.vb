@@ -626,6 +626,7 @@ Public Class clsSOCIESubCategory
 
             ' ----------- audit trial process
             If clsExtended.gf_AuditTrialInsert(sFormName, "", "", "", sCategoryCode.Value, "", "", "", "", sOtherInfo, "", "", "", sCategoryCodeAction, sAction, True, "") = False Then
+                clsConnection.gf_RollbackTrans()
                 gf_SaveRecord = False
                 Exit Function
             End If
@@ -756,6 +757,7 @@ Public Class clsSOCIESubCategory
                 sCodeAction = gf_RetrieveExistingCode(sFinSubCategoryCode)
                 ' ----------- audit trial process
                 If clsExtended.gf_AuditTrialInsert(sFormName, "", "", "", sCodeAction, "", "", "", "", "", "", "", "", "", "Delete", True, "") = False Then
+                    clsConnection.gf_RollbackTrans()
                     gf_DeleteRecord = False
                     Exit Function
                 End If
