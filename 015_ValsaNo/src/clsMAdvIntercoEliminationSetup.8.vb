@@ -95,7 +95,9 @@ Partial Public Class clsMAdvIntercoEliminationSetup
                     End If
                 Next
             End With
+            Return True
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -143,6 +145,7 @@ Partial Public Class clsMAdvIntercoEliminationSetup
                 Next i
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
