@@ -481,6 +481,7 @@ Public Class clsMAdvIntercoStockExcludeSetup
             End If
 
             clsConnection.gf_CommitTrans()
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
