@@ -32,4 +32,30 @@ Public Class IntercoEliminationImportTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Unticking one of two selected inventories that the tag grid still uses, with Yes to the removal
+    ''' prompt, removes nothing because fewer than two would remain, so the inventory is ticked again.
+    ''' </summary>
+    <Fact>
+    Public Sub UntickedInventoryStaysTickedWhenFewerThanTwoWouldRemain()
+        Dim dgCOASelect As New DrateTix.FMerge_DataGridViewEntry
+        dgCOASelect.Columns.Add("Fin_Adv_StockCode", "")
+        dgCOASelect.Columns.Add("Select", "")
+        dgCOASelect.Rows.Add(7, False)
+        dgCOASelect.Rows.Add(8, True)
+        Dim dgCOAAll As New DrateTix.FMerge_DataGridViewEntry
+        For i As Integer = 0 To 3
+            dgCOAAll.Columns.Add("C" & i, "")
+        Next
+        dgCOAAll.Rows.Add()
+        dgCOAAll.Rows(0).Cells(2).Tag = 7
+        dgCOAAll.Rows(0).Cells(3).Tag = 8
+
+        Using New MessageBoxCloser(DialogResult.Yes)
+            Call New ValsaNo.clsMAdvIntercoEliminationSetup().gf_ValidateDgDetail_DgCOAElimination(New ErrorProvider, dgCOASelect, 1, 0, New CheckBox, dgCOAAll, New DrateTix.FMerge_DataGridViewEntry)
+        End Using
+
+        Assert.True(CBool(dgCOASelect.Rows(0).Cells("Select").Value))
+    End Sub
+
 End Class
