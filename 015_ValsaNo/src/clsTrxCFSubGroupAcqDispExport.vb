@@ -229,7 +229,13 @@ Public Class clsTrxCFSubGroupAcqDispExport
             ' This fills the six tables of lDSExport that gf_ExecuteExcel receives below.
             ' gf_ClearDatatable must run first because it rebuilds the columns these rows are
             ' written into.
-            gf_InitializeExcel(chkWithRecord.Checked, cboPeriod, cboGroup)
+            If gf_InitializeExcel(chkWithRecord.Checked, cboPeriod, cboGroup) = False Then
+                gclsError.gf_ErrorHandler("Error occur while rerieve export data", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
+                gf_ExportTemplate = False
+                excelApplication.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(excelApplication, excelWorkBook)
+                Exit Function
+            End If
 
             ' ***Define the excel name ******
             strFileName = txtFileName.Text.Trim
@@ -477,8 +483,7 @@ Public Class clsTrxCFSubGroupAcqDispExport
                     If .Tables.Count > 0 Then
                         ' The procedure must return exactly three result sets, renamed by position
                         ' to acquisitions, disposals and exchange-reserve disposals. Any other
-                        ' count returns False at once, so the COA, Ex Reserve COA and entity lists
-                        ' below are also skipped and all six sheets go out empty.
+                        ' count returns False at once, and the export stops with a message.
                         If .Tables.Count = 3 Then
                             For intLoop = 0 To .Tables.Count - 1
                                 If intLoop = 0 Then .Tables(intLoop).TableName = "dtblAcq"
