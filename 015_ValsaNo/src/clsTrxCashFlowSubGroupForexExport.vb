@@ -276,7 +276,13 @@ Public Class clsTrxCashFlowSubGroupForexExport
             gf_ClearDatatable()
             gf_ExportTemplate = True
 
-            gf_InitializeExcel(chkWithRecord.Checked, cboGroup, cboPeriod)
+            If gf_InitializeExcel(chkWithRecord.Checked, cboGroup, cboPeriod) = False Then
+                gclsError.gf_ErrorHandler("Error occur while rerieve export data", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
+                excelApp.DisplayAlerts = False
+                gf_KillExcelProcess(excelApp, excelWb)
+                gf_ExportTemplate = False
+                Exit Try
+            End If
 
             strFileName = txtFileName.Text.Trim
             ' A blank name gives "CF Sub-group Info Forex_<group>_<CurrentYear>_<period>". The
@@ -520,7 +526,7 @@ Public Class clsTrxCashFlowSubGroupForexExport
                         ' The procedure must return exactly three result sets, in the order forex,
                         ' NCI/Acq/Disp Other, NCI/Acq/Disp EX. They are renamed so the blocks
                         ' below can find them by name. Any other count returns False before the
-                        ' lookup lists are filled, leaving every table empty.
+                        ' lookup lists are filled, and the export stops with a message.
                         If .Tables.Count = 3 Then
                             For iCount = 0 To .Tables.Count - 1
                                 If iCount = 0 Then .Tables(iCount).TableName = "dtblForex"
