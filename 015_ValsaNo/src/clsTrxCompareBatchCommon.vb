@@ -400,6 +400,7 @@ Public Class clsTrxCompareBatchCommon
                                 EntityDesc = drEntity(0).Item("Short_Description")
                                 gs_ReplaceFileNameNotAllowSpecialChar(EntityDesc)
                                 EntityDesc = EntityDesc.ToLower.Replace("'", "''")
+                                Dim EntityLike As String = System.Text.RegularExpressions.Regex.Replace(EntityDesc, "[\[\]%]", "[$0]")
 
                                 ' File names are padded with a space on each side so the entity
                                 ' description only matches as whole words. For example, "North
@@ -407,7 +408,7 @@ Public Class clsTrxCompareBatchCommon
                                 ' the description "north branch" but not "north". When several
                                 ' files match, the first row in dtExcel wins, and all .xls rows
                                 ' are added before the .xlsx rows.
-                                Dim dr As DataRow() = dtExcel.Select("FileNameNoExtWithSpace LIKE '% " & EntityDesc & " %' OR FileNameNoExtWithSpace = ' " & EntityDesc & " ' OR FileNameNoExtWithSpace LIKE '% " & EntityDesc & " '")
+                                Dim dr As DataRow() = dtExcel.Select("FileNameNoExtWithSpace LIKE '% " & EntityLike & " %' OR FileNameNoExtWithSpace = ' " & EntityDesc & " ' OR FileNameNoExtWithSpace LIKE '% " & EntityLike & " '")
                                 'show excel found
                                 If dr.Length > 0 Then
                                     .Rows(i).Cells("FileName").Value = dr(0).Item("FileName")
@@ -431,8 +432,9 @@ Public Class clsTrxCompareBatchCommon
                                     EntityDesc = drEntity(0).Item("Short_Description")
                                     gs_ReplaceFileNameNotAllowSpecialChar(EntityDesc)
                                     EntityDesc = EntityDesc.ToLower.Replace("'", "''")
+                                    Dim EntityLike As String = System.Text.RegularExpressions.Regex.Replace(EntityDesc, "[\[\]%]", "[$0]")
 
-                                    Dim dr As DataRow() = dtExcel.Select("FileNameNoExtWithSpace LIKE '% " & EntityDesc & " %' OR FileNameNoExtWithSpace = ' " & EntityDesc & " ' OR FileNameNoExtWithSpace LIKE '% " & EntityDesc & " '")
+                                    Dim dr As DataRow() = dtExcel.Select("FileNameNoExtWithSpace LIKE '% " & EntityLike & " %' OR FileNameNoExtWithSpace = ' " & EntityDesc & " ' OR FileNameNoExtWithSpace LIKE '% " & EntityLike & " '")
                                     'show excel found
                                     If dr.Length > 0 Then
                                         .Rows(i).Cells("FileName").Value = dr(0).Item("FileName")
@@ -461,7 +463,7 @@ Public Class clsTrxCompareBatchCommon
 
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
 
