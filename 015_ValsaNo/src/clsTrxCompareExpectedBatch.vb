@@ -577,7 +577,7 @@ Public Class clsTrxCompareExpectedBatch
             Exit Function
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
@@ -703,7 +703,13 @@ Public Class clsTrxCompareExpectedBatch
 
             'Initialize Excel
             gf_ClearDatatable()
-            gf_InitializeExcel(sFinCompareVerCode, cboPeriod, strEntityCode, sErrorMsg)
+            If gf_InitializeExcel(sFinCompareVerCode, cboPeriod, strEntityCode, sErrorMsg) = False Then
+                If sErrorMsg = "" Then sErrorMsg = "Error occur while rerieve export data"
+                lExcelApp.DisplayAlerts = False
+                gf_KillExcelProcess(lExcelApp, lExcelWb)
+                gf_ExportExpectedTemplate = False
+                Exit Function
+            End If
             strFileName = clsExtended.IsDBStrNull(dgvDetail.Rows(intRow).Cells("FileName").Value)
 
             strEntityShortDesc = ""
@@ -1201,9 +1207,8 @@ Public Class clsTrxCompareExpectedBatch
             Dim intCount As Integer = 0
 
             ' ".xls" is searched as text, so "Plan" becomes "Plan.xls" while "Plan.xlsx" is kept
-            ' as it is. The search is case-sensitive, so "Plan.XLS" would also get ".xls"
-            ' appended.
-            intCount = strFileName.Text.IndexOf(".xls")
+            ' as it is. The search ignores case, so "Plan.XLS" is also kept as it is.
+            intCount = strFileName.Text.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             'Add .xls file extension if user key in filename without file extension
 
