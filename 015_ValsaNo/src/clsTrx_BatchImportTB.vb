@@ -28,6 +28,7 @@ Public Class clsTrx_BatchImportTB
         Dim strMessage As String = ""
         Dim sClosingPeriodOBTB As String
 
+        Dim blnInTrans As Boolean = False
         Try
             If CBool(dgvDetail.Rows(intRow).Cells("Select").Value) = False Then
                 Return False
@@ -52,6 +53,7 @@ Public Class clsTrx_BatchImportTB
 
             Dim lblJournalNo As New Label()
             FMergeBusiness.clsConnection.gf_BeginTrans()
+            blnInTrans = True
             dgvDetail.Rows(intRow).Cells("Status").Value = "Retrieve the Journal No Before Remove the Foreign Exhange "
             intJourNo = pclsWProcessTB.gf_RetrieveAvailableJournalNo(sFinEntityCode, sClosingPeriodTB)
             If Not intJourNo = "0" Then
@@ -472,6 +474,7 @@ Public Class clsTrx_BatchImportTB
             dgvDetail.Rows(intRow).Cells("Status").Style.BackColor = Color.LimeGreen
             FMergeBusiness.clsConnection.gf_CommitTrans()
         Catch ex As Exception
+            If blnInTrans Then FMergeBusiness.clsConnection.gf_RollbackTrans()
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
             Return False
         End Try
@@ -1154,6 +1157,7 @@ Public Class clsTrx_BatchImportTB
         Dim nmdMRETBExchangeGain As New DrateTix.FMerge_NumberBox
         Dim nmdOutstandingForexExchange As New DrateTix.FMerge_NumberBox
 
+        Dim blnInTrans As Boolean = False
         Try
 
             rbtnNonEquity.Checked = True
@@ -1184,6 +1188,7 @@ Public Class clsTrx_BatchImportTB
 
             lblJournalNo = New Label()
             FMergeBusiness.clsConnection.gf_BeginTrans()
+            blnInTrans = True
 
 
             dgvDetail.Rows(intRow).Cells("Status").Value = "Retrieve the Journal No Before Remove the Foreign Exhange "
@@ -1532,6 +1537,7 @@ Public Class clsTrx_BatchImportTB
             FMergeBusiness.clsConnection.gf_CommitTrans()
 
         Catch ex As Exception
+            If blnInTrans Then FMergeBusiness.clsConnection.gf_RollbackTrans()
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
             Return False
         End Try

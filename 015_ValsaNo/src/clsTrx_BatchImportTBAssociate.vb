@@ -22,6 +22,7 @@ Public Class clsTrx_BatchImportTBAssociate
     ''' progress. A failure rolls back, shows a message on a yellow cell and returns False.
     ''' </summary>
     Public Function gf_SaveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef strDirectory As String, ByRef intRow As Integer, ByRef sFormName As String) As Boolean
+        Dim blnInTrans As Boolean = False
         Try
 
             Dim objModuleInfo As New DrateTix.FMerge_LookUp
@@ -66,6 +67,7 @@ Public Class clsTrx_BatchImportTBAssociate
 
             'Save record as process
             FMergeBusiness.clsConnection.gf_BeginTrans()
+            blnInTrans = True
             dgvDetail.Rows(intRow).Cells("Status").Value = "Process excel file"
             ' Progress continues from gf_Validate, which leaves it at 40 when every check passes.
             ' It then reads 60 here, 80 after the import, 82 and 84 at the checks, and 100 on
@@ -157,6 +159,7 @@ Public Class clsTrx_BatchImportTBAssociate
 
         Catch ex As Exception
             ' Any exception puts its message in Status, and the row returns False.
+            If blnInTrans Then FMergeBusiness.clsConnection.gf_RollbackTrans()
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
             Return False
         End Try
