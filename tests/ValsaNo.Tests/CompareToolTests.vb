@@ -57,4 +57,18 @@ Public Class CompareToolTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A mapping line without a code is flagged on the code box, the field the user has to fill.
+    ''' </summary>
+    <Fact>
+    Public Sub MappingWithoutCodeIsFlaggedOnTheCodeBox()
+        Dim objError As New ErrorProvider
+        Dim txtCode As New FMerge_TextBox
+        Dim cboTBCode As New ComboBox
+
+        Assert.False(New ValsaNo.clsTrxCompareMap().gf_Validate(objError, txtCode, cboTBCode, New DataTable))
+        Assert.Equal("Please define the data.", objError.GetError(txtCode))
+        Assert.Equal("", objError.GetError(cboTBCode))
+    End Sub
+
 End Class

@@ -31,4 +31,21 @@ Public Class DataExtractAndBatchImportTests
         Assert.Equal("Invalid file.", objError.GetError(txtImportLocation))
     End Sub
 
+    ''' <summary>
+    ''' A sub-group acquisition/disposal workbook whose exchange reserve sheet has lines but whose
+    ''' disposal sheet is empty still gets the type 3 main row that those lines are saved under.
+    ''' </summary>
+    <Fact>
+    Public Sub SubGroupAcqDispImportKeepsExchangeLinesWithoutDisposals()
+        Const flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim cls As New ValsaNo.clsTrxCFSubGroupAcqDispImportBatch
+        Dim tables() As Object = {New DataTable, New DataTable, New DataTable, New DataTable}
+        cls.GetType().GetMethod("gf_BuildImportDataTable", flags).Invoke(cls, tables)
+        CType(tables(3), DataTable).Rows.Add("101", "500", "1", 500, "Exchange reserve")
+
+        cls.GetType().GetMethod("gf_InitializeCFSubGroupInfoMainData", flags).Invoke(cls, tables)
+
+        Assert.Equal("3", Assert.Single(CType(tables(0), DataTable).Rows.Cast(Of DataRow)())("TransactionType"))
+    End Sub
+
 End Class
