@@ -316,6 +316,8 @@ Public Class clsTrxIntercoOffSetSubGroupExport
                 gclsError.gf_ErrorHandler( _
                 CStr(IIf(sRetrieveErrorMsg <> "", sRetrieveErrorMsg, "Error occur while rerieve export data")), _
                 MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
+                xlApp.DisplayAlerts = False
+                clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
                 Return False
             End If
             '' Phase 2 - 20100108 - End
