@@ -321,8 +321,9 @@ Public Class clsTrxSOCIEEntryTemplate
                 .Columns(4).ReadOnly = True
                 .Columns(4).DefaultCellStyle.BackColor = Color.Beige
             End With
+            gf_IntializeForm = True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
