@@ -1809,6 +1809,9 @@ Public Class clsExtended
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(xlWorkBook)
                 xlWorkBook = Nothing
             End If
+            ' Excel keeps this setting after it quits, so the user's own Excel would go on
+            ' ignoring files opened from the shell.
+            xlApp.IgnoreRemoteRequests = False
             xlApp.Quit()
 
             Dim iProcessId As IntPtr
