@@ -56,4 +56,30 @@ Public Class EditCOAMappingTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The detail of a level 2 account lists only the source lines mapped under it: a line with no
+    ''' level 4 account read after a mapped one does not take over that line's level codes.
+    ''' </summary>
+    <Fact>
+    Public Sub AccountDetailLeavesOutAnUnmappedLineReadAfterAMappedOne()
+        Using frm As New ValsaNo.Trx_Edit_COAMapping
+            Dim dgvDetail As DrateTix.FMerge_DataGridViewEntry = frm.Controls.Find("dgvLevel2Detail", True)(0)
+            Dim dtbl As Func(Of String, DataTable) = Function(s) CType(frm.GetType().GetField(s, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm), DataTable)
+            Dim dtblMapping As DataTable = dtbl("dtblMapping")
+            Dim dtblL3 As DataTable = dtbl("dtblL3")
+            Dim dtblL4 As DataTable = dtbl("dtblL4")
+            Dim cls As New ValsaNo.clsTrxEditCOAMapping
+            dtblL3.Rows.Add("3", "2", "L3", "Level three", "0", "0", "0")
+            dtblL4.Rows.Add("41", "3", "401", "Cash", "0", "0", False, "0")
+            dtblMapping.Rows.Add("1000", "Cash at bank", "41")
+            dtblMapping.Rows.Add("2000", "Suspense", "")
+
+            cls.gf_InitializeDGVAccountDetail(dgvDetail, False)
+            cls.gs_InitializeDGVAccountDetailData("2", 2, dtblMapping, dgvDetail, New CheckBox, dtbl("dtblTB"), dtblL4, dtblL3)
+
+            Assert.Equal(1, dgvDetail.Rows.Count)
+            Assert.Equal("1000", dgvDetail.Rows(0).Cells("Code").Value)
+        End Using
+    End Sub
+
 End Class
