@@ -175,6 +175,7 @@ Public Class clsTrxInvTELNODORBatch
                 .Columns("Select").Width = 50
 
             End With
+            Return True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         Finally
@@ -241,7 +242,7 @@ Public Class clsTrxInvTELNODORBatch
             pgTransactionYearType = TransactionYearType
             clsExtended.gf_retrieveLookUpPeriod(cboPeriod, "")
             lblPeriod.Text = pgTransactionYearType
-
+            Return True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
             Return False

@@ -228,6 +228,7 @@ Public Class clsTrxInvtranSetupBatch
             End With
             'Use for Grd_Details filter.
             gf_InitializeGroupLookUp(cboAgrGroup)
+            Return True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
