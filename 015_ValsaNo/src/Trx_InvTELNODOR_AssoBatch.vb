@@ -698,11 +698,13 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                                 sAgrGroup = ""
                                                 sGrpRemark = ""
 
-                                                pclsTrxInvtranSetupBatch.gf_ReversePrevJournal_SupportSchedule(cboGroup, cboAgrGroup, calForm, sSalesNInsertRqt, cboPeriod, "", sAgrGroup, True, sGrpRemark)
+                                                blnSuccess = pclsTrxInvtranSetupBatch.gf_ReversePrevJournal_SupportSchedule(cboGroup, cboAgrGroup, calForm, sSalesNInsertRqt, cboPeriod, "", sAgrGroup, True, sGrpRemark)
 
                                                 StatusProgress(sIncomeSelected, "")
 
-                                                If Not pclsTrxInvTELNODORBatch.gf_RetrieveBatchData(dgResult, sSalesNInsertRqt, cboPeriod, sIncomeSelected, cboMIBS, cboMIPL, txtTotalCredit, txtTotalDebit) Then
+                                                If Not blnSuccess Then
+                                                    StatusProgress(sIncomeSelected, "The previous journal could not be checked.")
+                                                ElseIf Not pclsTrxInvTELNODORBatch.gf_RetrieveBatchData(dgResult, sSalesNInsertRqt, cboPeriod, sIncomeSelected, cboMIBS, cboMIPL, txtTotalCredit, txtTotalDebit) Then
                                                     StatusProgress(sIncomeSelected, resourcesError.GetString("RetrieveAmoscheduleFail"))
                                                     blnSuccess = False
                                                     Activate()

@@ -729,9 +729,11 @@ Public Class Trx_InvTELNODOR_Batch
                                                 Dim sPeriodCode As String = ""
                                                 ' sYearCode and sPeriodCode start empty and are
                                                 ' passed on to gf_LoadWizardResult after this call.
-                                                pclsTrxInvtranSetupBatch.gf_ReversePrevJournal_SupportSchedule(cboGroup, cboAgrGroup, dtmPicker, sAggregateCode, cboPeriod, "", sYearCode, True, sPeriodCode)
+                                                blnNoError = pclsTrxInvtranSetupBatch.gf_ReversePrevJournal_SupportSchedule(cboGroup, cboAgrGroup, dtmPicker, sAggregateCode, cboPeriod, "", sYearCode, True, sPeriodCode)
                                                 StatusProgress(sInvTELNODORTrnsID, "") 'Display success message when no error genarated
-                                                If pclsTrxInvTELNODORBatch.gf_RetrieveBatchData(dgResult, sInvTELNODOR, cboPeriod, sUsedNCI, cboMIBS, cboMIPL, txtTotalCredit, txtTotalDebit) = False Then
+                                                If blnNoError = False Then
+                                                    StatusProgress(sInvTELNODORTrnsID, "The previous journal could not be checked.", False)
+                                                ElseIf pclsTrxInvTELNODORBatch.gf_RetrieveBatchData(dgResult, sInvTELNODOR, cboPeriod, sUsedNCI, cboMIBS, cboMIPL, txtTotalCredit, txtTotalDebit) = False Then
                                                     StatusProgress(sInvTELNODORTrnsID, FMergeBusiness.clsError.resourcesError.GetString("RetrieveAmoscheduleFail"), False)
                                                     blnNoError = False
                                                     Activate()

@@ -682,13 +682,15 @@ Public Class Trx_InvtranAsso_Batch
                                                     ' Both start empty and are passed to the reversal
                                                     ' call and then to gf_LoadWizardResult.
                                                     Dim sJERegnNo As String = "", sChkCode As String = ""
-                                                    pclsTrxInvtranSetupBatch.gf_ReversePrevJournal_SupportSchedule(cboGroup, cboAgrGroup, dtp, Item, cboPeriod, , sJERegnNo, True, sChkCode)
+                                                    blnIsError = pclsTrxInvtranSetupBatch.gf_ReversePrevJournal_SupportSchedule(cboGroup, cboAgrGroup, dtp, Item, cboPeriod, , sJERegnNo, True, sChkCode)
 
                                                     StatusProgress(SelectBatchIndex, "")
                                                     ' Fills dgResult and the total boxes from the
                                                     ' collected code lists. A failure here leads to the
                                                     ' rollback below.
-                                                    If Not pclsTrxInvtranSetupBatch.gf_RetrieveBatchData(dgResult, InvTranCode, cboPeriod, InvTranNCICode, cboMIBS, cboMIPL, txtTotalCredit, txtTotalDebit) Then
+                                                    If Not blnIsError Then
+                                                        StatusProgress(SelectBatchIndex, "The previous journal could not be checked.")
+                                                    ElseIf Not pclsTrxInvtranSetupBatch.gf_RetrieveBatchData(dgResult, InvTranCode, cboPeriod, InvTranNCICode, cboMIBS, cboMIPL, txtTotalCredit, txtTotalDebit) Then
                                                         StatusProgress(SelectBatchIndex, resourcesError.GetString("RetrieveAmoscheduleFail")) : blnIsError = False
                                                         Activate() : Application.DoEvents() : Me.BringToFront() : Activate()
                                                     End If

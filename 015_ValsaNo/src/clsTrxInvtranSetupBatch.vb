@@ -1231,6 +1231,7 @@ Public Class clsTrxInvtranSetupBatch
             End If
 
         Catch ex As Exception
+            gf_ReversePrevJournal_SupportSchedule = False
         End Try
     End Function
     ''' <summary>
