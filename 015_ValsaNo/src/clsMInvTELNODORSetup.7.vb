@@ -362,7 +362,10 @@ Partial Public Class clsMInvTELNODORSetup
                 sOperation = "Insert"
             Else
                 '2014.07.02
-                gf_RetrieveRecord(sFinCode, sNewField)
+                If gf_RetrieveRecord(sFinCode, sNewField) = False Then
+                    gf_SaveMainRecord = False
+                    Exit Function
+                End If
                 ' sNewField holds the stored code. When it differs from the entered code,
                 ' sOldField becomes the change message for the audit entry. It stays empty when
                 ' the code is unchanged.
@@ -501,7 +504,7 @@ Partial Public Class clsMInvTELNODORSetup
             UnrealProfRecognisedBF.Value = IsDBNumberNull(txtUnrealProfReconBF.Text)
             Fin_TaxRateCatCode.Value = cboTaxRateCategory.Text("Fin_TaxRateCode")
             Fin_DeferTaxCode.Value = cboDeferTax.Text("Fin_COA_Code")
-            DeferTaxAmt.Value = txtDeferTax.Text
+            DeferTaxAmt.Value = IsDBNumberNull(txtDeferTax.Text)
             Fin_TaxExpensesCode.Value = cboTaxExp.Text("Fin_COA_Code")
 
             Fin_TaxExpCodeRealisation.Value = cboTaxExpRealisation.Text("Fin_COA_Code")

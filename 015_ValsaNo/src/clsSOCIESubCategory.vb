@@ -485,7 +485,7 @@ Public Class clsSOCIESubCategory
 
             ' The count comes back through the ByRef argument, and any count above zero blocks the
             ' delete or edit.
-            gf_Validate(sFinSubCategoryCode, iCount)
+            If gf_Validate(sFinSubCategoryCode, iCount) = False Then Return False
 
             If iCount > 0 Then
                 gclsError.gf_ErrorHandler("LevelThreeFour", MessageBoxButtons.OK, MessageBoxIcon.Hand, False)
@@ -626,6 +626,7 @@ Public Class clsSOCIESubCategory
 
             ' ----------- audit trial process
             If clsExtended.gf_AuditTrialInsert(sFormName, "", "", "", sCategoryCode.Value, "", "", "", "", sOtherInfo, "", "", "", sCategoryCodeAction, sAction, True, "") = False Then
+                clsConnection.gf_RollbackTrans()
                 gf_SaveRecord = False
                 Exit Function
             End If
@@ -756,6 +757,7 @@ Public Class clsSOCIESubCategory
                 sCodeAction = gf_RetrieveExistingCode(sFinSubCategoryCode)
                 ' ----------- audit trial process
                 If clsExtended.gf_AuditTrialInsert(sFormName, "", "", "", sCodeAction, "", "", "", "", "", "", "", "", "", "Delete", True, "") = False Then
+                    clsConnection.gf_RollbackTrans()
                     gf_DeleteRecord = False
                     Exit Function
                 End If

@@ -175,6 +175,7 @@ Public Class clsTrxInvTELNODORBatch
                 .Columns("Select").Width = 50
 
             End With
+            Return True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         Finally
@@ -241,8 +242,10 @@ Public Class clsTrxInvTELNODORBatch
             pgTransactionYearType = TransactionYearType
             clsExtended.gf_retrieveLookUpPeriod(cboPeriod, "")
             lblPeriod.Text = pgTransactionYearType
-
+            Return True
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
 
     End Function
@@ -470,6 +473,8 @@ Public Class clsTrxInvTELNODORBatch
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 

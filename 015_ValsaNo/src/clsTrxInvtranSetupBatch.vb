@@ -228,6 +228,7 @@ Public Class clsTrxInvtranSetupBatch
             End With
             'Use for Grd_Details filter.
             gf_InitializeGroupLookUp(cboAgrGroup)
+            Return True
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
@@ -1230,6 +1231,7 @@ Public Class clsTrxInvtranSetupBatch
             End If
 
         Catch ex As Exception
+            gf_ReversePrevJournal_SupportSchedule = False
         End Try
     End Function
     ''' <summary>

@@ -321,8 +321,9 @@ Public Class clsTrxSOCIEEntryTemplate
                 .Columns(4).ReadOnly = True
                 .Columns(4).DefaultCellStyle.BackColor = Color.Beige
             End With
+            gf_IntializeForm = True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -604,6 +605,7 @@ Public Class clsTrxSOCIEEntryTemplate
                         .Rows(i).Cells("SOCIESub").ErrorText = ""
                         .Rows(i).Cells("DrCOA").ErrorText = ""
                         .Rows(i).Cells("CrCOA").ErrorText = ""
+                        .Rows(i).Cells("Amount").ErrorText = ""
 
                         If IsDBStrNull(.Rows(i).Cells("SOCIEMain").Tag) <> "" Then
                             If IsDBStrNull(.Rows(i).Cells("SOCIESub").Value) = "" Then
@@ -1506,8 +1508,7 @@ Public Class clsTrxSOCIEEntryTemplate
 
             iCountValidated = 0
 
-            ' Only the count is examined here; the Boolean result of this call is not used.
-            gf_Validate(sFinTemplateCode, iCountValidated)
+            If gf_Validate(sFinTemplateCode, iCountValidated) = False Then Return False
 
             If iCountValidated > 0 Then
                 gclsError.gf_ErrorHandler("LevelThreeFour", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
