@@ -31,11 +31,12 @@ Public Class CompareToolTests
         Using frm As New ValsaNo.Trx_Compare_Tool
             Dim tabInfomation As TabControl = frm.Controls.Find("tabInfomation", True)(0)
             tabInfomation.SelectedIndex = 1
-            GetType(ValsaNo.Trx_Compare_Tool).GetField("mblnDirty", flags).SetValue(frm, FMergeBusiness.clsData.Modified.Dirty)
+            Dim fldDirty As Reflection.FieldInfo = GetType(ValsaNo.Trx_Compare_Tool).GetField("mblnDirty", flags)
+            fldDirty.SetValue(frm, FMergeBusiness.clsData.Modified.Dirty)
 
             GetType(ValsaNo.Trx_Compare_Tool).GetMethod("TabInfomation_Click", flags).Invoke(frm, New Object() {tabInfomation, EventArgs.Empty})
 
-            Assert.Equal(FMergeBusiness.clsData.Modified.Dirty, CType(GetType(ValsaNo.Trx_Compare_Tool).GetField("mblnDirty", flags).GetValue(frm), FMergeBusiness.clsData.Modified))
+            Assert.Equal(FMergeBusiness.clsData.Modified.Dirty, CType(fldDirty.GetValue(frm), FMergeBusiness.clsData.Modified))
         End Using
     End Sub
 
@@ -48,11 +49,12 @@ Public Class CompareToolTests
         Const flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         Using New MessageBoxCloser(DialogResult.Yes)
             Using frm As New ValsaNo.Trx_Compare_Jr(New DataTable, 2, "1")
-                GetType(ValsaNo.Trx_Compare_Jr).GetField("mblnDirty", flags).SetValue(frm, FMergeBusiness.clsData.Modified.Dirty)
+                Dim fldDirty As Reflection.FieldInfo = GetType(ValsaNo.Trx_Compare_Jr).GetField("mblnDirty", flags)
+                fldDirty.SetValue(frm, FMergeBusiness.clsData.Modified.Dirty)
 
                 GetType(ValsaNo.Trx_Compare_Jr).GetMethod("tlbBsForm_ToolBarbtnClose_Click", flags).Invoke(frm, Nothing)
 
-                Assert.Equal(FMergeBusiness.clsData.Modified.Dirty, CType(GetType(ValsaNo.Trx_Compare_Jr).GetField("mblnDirty", flags).GetValue(frm), FMergeBusiness.clsData.Modified))
+                Assert.Equal(FMergeBusiness.clsData.Modified.Dirty, CType(fldDirty.GetValue(frm), FMergeBusiness.clsData.Modified))
             End Using
         End Using
     End Sub
