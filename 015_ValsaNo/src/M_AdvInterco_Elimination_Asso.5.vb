@@ -62,19 +62,23 @@ Partial Public Class M_AdvInterco_Elimination_Asso
             MsgBox(ex.Message)
         End Try
     End Sub
+    ''' <summary>
+    ''' Writes the cell's value back in number-box form, only when that changes its text.
+    ''' </summary>
+    Private Sub pf_FormatNumberCell(ByVal cell As System.Windows.Forms.DataGridViewCell)
+        Dim sFormatted As String = DrateTix.clsExtend.gf_NumBoxFormatNumber(cell.Value)
+        If sFormatted <> clsExtended.IsDBStrNull(cell.Value) Then cell.Value = sFormatted
+    End Sub
     Private Sub dgvShareholding_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvShareholding.CellEndEdit
-        Dim sFormatted As String
         With dgvShareholding
             If .SelectedCells.Count > 0 Then
                 .SelectedCells(0).ErrorText = ""
                 If e.ColumnIndex = .Columns("Percentage").Index Then
-                    sFormatted = DrateTix.clsExtend.gf_NumBoxFormatNumber(.Item(.Columns("Percentage").Index, e.RowIndex).Value)
-                    If sFormatted <> clsExtended.IsDBStrNull(.Item(.Columns("Percentage").Index, e.RowIndex).Value) Then .Item(.Columns("Percentage").Index, e.RowIndex).Value = sFormatted
+                    pf_FormatNumberCell(.Item(.Columns("Percentage").Index, e.RowIndex))
                     .Item(.Columns("Percentage").Index, e.RowIndex).Style.BackColor = Color.White
                 End If
                 If e.ColumnIndex = .Columns("NCI").Index Then
-                    sFormatted = DrateTix.clsExtend.gf_NumBoxFormatNumber(.Item(.Columns("NCI").Index, e.RowIndex).Value)
-                    If sFormatted <> clsExtended.IsDBStrNull(.Item(.Columns("NCI").Index, e.RowIndex).Value) Then .Item(.Columns("NCI").Index, e.RowIndex).Value = sFormatted
+                    pf_FormatNumberCell(.Item(.Columns("NCI").Index, e.RowIndex))
                     .Item(.Columns("NCI").Index, e.RowIndex).Style.BackColor = Color.White
                 End If
             End If
@@ -156,18 +160,15 @@ Partial Public Class M_AdvInterco_Elimination_Asso
         End Try
     End Sub
     Private Sub dgvEffectivePercentage_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvEffectivePercentage.CellEndEdit
-        Dim sFormatted As String
         With dgvEffectivePercentage
             If .SelectedCells.Count > 0 Then
                 .SelectedCells(0).ErrorText = ""
                 If e.ColumnIndex = .Columns("Percentage").Index Then
-                    sFormatted = DrateTix.clsExtend.gf_NumBoxFormatNumber(.Item(.Columns("Percentage").Index, e.RowIndex).Value)
-                    If sFormatted <> clsExtended.IsDBStrNull(.Item(.Columns("Percentage").Index, e.RowIndex).Value) Then .Item(.Columns("Percentage").Index, e.RowIndex).Value = sFormatted
+                    pf_FormatNumberCell(.Item(.Columns("Percentage").Index, e.RowIndex))
                     .Item(.Columns("Percentage").Index, e.RowIndex).Style.BackColor = Color.White
                 End If
                 If e.ColumnIndex = .Columns("NCI").Index Then
-                    sFormatted = DrateTix.clsExtend.gf_NumBoxFormatNumber(.Item(.Columns("NCI").Index, e.RowIndex).Value)
-                    If sFormatted <> clsExtended.IsDBStrNull(.Item(.Columns("NCI").Index, e.RowIndex).Value) Then .Item(.Columns("NCI").Index, e.RowIndex).Value = sFormatted
+                    pf_FormatNumberCell(.Item(.Columns("NCI").Index, e.RowIndex))
                     .Item(.Columns("NCI").Index, e.RowIndex).Style.BackColor = Color.White
                 End If
             End If
