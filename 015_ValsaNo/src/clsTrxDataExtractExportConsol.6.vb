@@ -290,10 +290,12 @@ Partial Public Class clsTrxDataExtractExportConsol
 
             clsExtended.gf_KillExcelProcess(xlAppExt1, xlBook)
 
-            If xlWB IsNot Nothing Then xlApp.Calculation = Microsoft.Office.Interop.Excel.XlCalculation.xlCalculationAutomatic
-            ' Sheets already refreshed before the error are saved as well. xlWB is Nothing when
-            ' opening the target workbook itself failed.
-            If xlWB IsNot Nothing Then xlWB.Save()
+            If xlWB IsNot Nothing Then
+                xlApp.Calculation = Microsoft.Office.Interop.Excel.XlCalculation.xlCalculationAutomatic
+                ' Sheets already refreshed before the error are saved as well. xlWB is Nothing when
+                ' opening the target workbook itself failed.
+                xlWB.Save()
+            End If
 
             xlApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(xlApp, xlWB)
