@@ -492,32 +492,28 @@ Public Class clsTrxEffectiveCOA
                                        ByRef sEntityCode As String, _
                                        ByRef sFin_Period_Code As String, _
                                        ByRef blnIsCOAWithSegment As Boolean) As Boolean
-        Try
-            Dim GroupCodeParameter As SqlParameter
-            Dim EntityCodeparameter As SqlParameter
-            Dim Fin_Period_CodeParameter As SqlParameter
-            Dim IsCOAWithSegment As SqlParameter
-            Dim strSQL As String
+        Dim GroupCodeParameter As SqlParameter
+        Dim EntityCodeparameter As SqlParameter
+        Dim Fin_Period_CodeParameter As SqlParameter
+        Dim IsCOAWithSegment As SqlParameter
+        Dim strSQL As String
 
-            ' Errors are passed on to the caller.
-            lDataSet = New DataSet
+        ' Errors are passed on to the caller.
+        lDataSet = New DataSet
 
-            GroupCodeParameter = New SqlParameter("@GroupCode", SqlDbType.Int)
-            EntityCodeparameter = New SqlParameter("@EntityCode", SqlDbType.Int)
-            Fin_Period_CodeParameter = New SqlParameter("@Fin_Period_Code", SqlDbType.Int)
-            IsCOAWithSegment = New SqlParameter("@IsCOAWithSegment", SqlDbType.Bit)
+        GroupCodeParameter = New SqlParameter("@GroupCode", SqlDbType.Int)
+        EntityCodeparameter = New SqlParameter("@EntityCode", SqlDbType.Int)
+        Fin_Period_CodeParameter = New SqlParameter("@Fin_Period_Code", SqlDbType.Int)
+        IsCOAWithSegment = New SqlParameter("@IsCOAWithSegment", SqlDbType.Bit)
 
-            GroupCodeParameter.Value = GroupId
-            EntityCodeparameter.Value = sEntityCode
-            Fin_Period_CodeParameter.Value = sFin_Period_Code
-            IsCOAWithSegment.Value = blnIsCOAWithSegment
+        GroupCodeParameter.Value = GroupId
+        EntityCodeparameter.Value = sEntityCode
+        Fin_Period_CodeParameter.Value = sFin_Period_Code
+        IsCOAWithSegment.Value = blnIsCOAWithSegment
 
-            lDataSet = FMergeBusiness.clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Trx_EffectiveCOA_Export", _
-                                                           New SqlParameter() {GroupCodeParameter, _
-                                           EntityCodeparameter, Fin_Period_CodeParameter, IsCOAWithSegment})
-        Catch ex As Exception
-            Throw
-        End Try
+        lDataSet = FMergeBusiness.clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Trx_EffectiveCOA_Export", _
+                                                       New SqlParameter() {GroupCodeParameter, _
+                                       EntityCodeparameter, Fin_Period_CodeParameter, IsCOAWithSegment})
     End Function
 
     ''' <summary>
