@@ -337,48 +337,43 @@ Public Class clsOCIAssociateForex
 
     ''' <summary>
     ''' Returns 1 when a W_OCIAssociateForex batch with this name exists for the current group, and
-    ''' 0 otherwise.
+    ''' 0 otherwise. Any failure is passed on to the caller, so gf_SaveRecord rolls back rather
+    ''' than deleting without a delete audit entry.
     ''' </summary>
     Public Function gf_RetrieveDeleteRecord(ByRef sBatchName As String) As Integer
         Dim sQuery As String
         Dim dsResult As DataSet
         Dim intNoOfBatch As Integer
 
-        Try
-            Dim strBatchName As String
+        Dim strBatchName As String
 
-            dsResult = New DataSet()
-            gf_RetrieveDeleteRecord = 0
+        dsResult = New DataSet()
+        gf_RetrieveDeleteRecord = 0
 
-            ' Single quotes are doubled because the name is embedded in a SQL literal. "A'B"
-            ' becomes "A''B".
-            strBatchName = sBatchName.Replace("'", "''")
-            ' Unlike the batch lookup list, this count is limited to the W_OCIAssociateForex type.
-            ' A batch of the same name under another type is not counted.
-            sQuery = "SELECT COUNT(*) as NoOfBatch FROM Trx_OCI_AssoJV_Batch_Main WITH (NOLOCK) WHERE GroupCode = '" & clsData.GroupId & "' AND BatchName = '" & strBatchName & "' AND " & _
-                     "      W_Type = 'W_OCIAssociateForex'"
+        ' Single quotes are doubled because the name is embedded in a SQL literal. "A'B"
+        ' becomes "A''B".
+        strBatchName = sBatchName.Replace("'", "''")
+        ' Unlike the batch lookup list, this count is limited to the W_OCIAssociateForex type.
+        ' A batch of the same name under another type is not counted.
+        sQuery = "SELECT COUNT(*) as NoOfBatch FROM Trx_OCI_AssoJV_Batch_Main WITH (NOLOCK) WHERE GroupCode = '" & clsData.GroupId & "' AND BatchName = '" & strBatchName & "' AND " & _
+                 "      W_Type = 'W_OCIAssociateForex'"
 
-            dsResult = clsConnection.gf_ExecuteDataset(sQuery)
-            If dsResult.Tables.Count > 0 Then
-                With dsResult
-                    With .Tables(0)
-                        If .Rows.Count > 0 Then
-                            intNoOfBatch = .Rows(0).Item("NoOfBatch")
+        dsResult = clsConnection.gf_ExecuteDataset(sQuery)
+        If dsResult.Tables.Count > 0 Then
+            With dsResult
+                With .Tables(0)
+                    If .Rows.Count > 0 Then
+                        intNoOfBatch = .Rows(0).Item("NoOfBatch")
 
-                            If intNoOfBatch > 0 Then
-                                gf_RetrieveDeleteRecord = 1
-                            Else
-                                gf_RetrieveDeleteRecord = 0
-                            End If
+                        If intNoOfBatch > 0 Then
+                            gf_RetrieveDeleteRecord = 1
+                        Else
+                            gf_RetrieveDeleteRecord = 0
                         End If
-                    End With
+                    End If
                 End With
-            End If
-        Catch ex As Exception
-            ' Any failure is passed on to the caller, so gf_SaveRecord rolls back rather than
-            ' deleting without a delete audit entry.
-            Throw
-        End Try
+            End With
+        End If
     End Function
 
     Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef txtAggregate As FMerge_TextBox, ByRef chkAll As CheckBox, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
