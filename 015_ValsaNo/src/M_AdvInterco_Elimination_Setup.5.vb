@@ -240,8 +240,9 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                 ' Any earlier error on the selected cell is cleared whenever an edit ends.
                 .SelectedCells(0).ErrorText = ""
                 If e.ColumnIndex = .Columns("Percentage").Index Then
-                    Dim sFormatted As String = DrateTix.clsExtend.gf_NumBoxFormatNumber(Me.dgvElimination.Item(Me.dgvElimination.Columns("Percentage").Index, e.RowIndex).Value)
-                    If sFormatted <> FMergeBusiness.clsExtended.IsDBStrNull(Me.dgvElimination.Item(Me.dgvElimination.Columns("Percentage").Index, e.RowIndex).Value) Then Me.dgvElimination.Item(Me.dgvElimination.Columns("Percentage").Index, e.RowIndex).Value = sFormatted
+                    Dim cellPercentage As DataGridViewCell = Me.dgvElimination.Item(Me.dgvElimination.Columns("Percentage").Index, e.RowIndex)
+                    Dim sFormatted As String = DrateTix.clsExtend.gf_NumBoxFormatNumber(cellPercentage.Value)
+                    If sFormatted <> FMergeBusiness.clsExtended.IsDBStrNull(cellPercentage.Value) Then cellPercentage.Value = sFormatted
                     Me.dgvElimination.Item(Me.dgvElimination.Columns("Percentage").Index, e.RowIndex).Style.BackColor = Color.White
                     dblNCI = FMergeBusiness.clsExtended.IsDBNumberNull(Me.dgvElimination.Item(Me.dgvElimination.Columns("Percentage").Index, e.RowIndex).Value)
                     ' The NCI cell is set to 100 minus the Percentage value, so the two always add
