@@ -286,26 +286,22 @@ Partial Public Class M_InvTELNODORSetup_Main
                         Dim sYearNo As String = cboDispYearFilter.Text
                         Dim frmDisp As M_InvTELNODORSetup_Disp
 
-                        Try
-                            ' The popup receives references to this form's dtblTranx,
-                            ' dtblUnrealProf and dtblDisp tables, not copies of the variables.
-                            frmDisp = New M_InvTELNODORSetup_Disp(sYearNo, sPeriod, sFinPerCode, sFinYearCode, dtblTranx, dtblUnrealProf, dtblDisp, Me.Name)
-                            frmDisp.ShowDialog()
-                            ' A recompute runs only when the popup reports a change, and it always
-                            ' starts from the transaction grid (code 0).
-                            If frmDisp.blnDirty = True Then
-                                mblnDirty = Modified.Yes
-                                ' The RowIndex cell is one-based and the compute expects a
-                                ' zero-based row. A display row showing RowIndex 3 therefore
-                                ' recomputes transaction row 2.
-                                pclsMInvTELNODORSetup.gf_DGVCompute(0, iRow - 1, dgvTranx, dtblTranx, dgvSales, dtblSales, dgvCost, dtblCosts, dgvUnrealProf, dtblUnrealProf, dgvDTA, dtblDTA, cboTaxRateCategory, dgvDisp, dtblDisp)
-                            End If
-                            frmDisp.Close()
-                            frmDisp.Dispose()
-                            frmDisp = Nothing
-                        Catch ex As Exception
-                            MsgBox(ex.Message)
-                        End Try
+                        ' The popup receives references to this form's dtblTranx,
+                        ' dtblUnrealProf and dtblDisp tables, not copies of the variables.
+                        frmDisp = New M_InvTELNODORSetup_Disp(sYearNo, sPeriod, sFinPerCode, sFinYearCode, dtblTranx, dtblUnrealProf, dtblDisp, Me.Name)
+                        frmDisp.ShowDialog()
+                        ' A recompute runs only when the popup reports a change, and it always
+                        ' starts from the transaction grid (code 0).
+                        If frmDisp.blnDirty = True Then
+                            mblnDirty = Modified.Yes
+                            ' The RowIndex cell is one-based and the compute expects a
+                            ' zero-based row. A display row showing RowIndex 3 therefore
+                            ' recomputes transaction row 2.
+                            pclsMInvTELNODORSetup.gf_DGVCompute(0, iRow - 1, dgvTranx, dtblTranx, dgvSales, dtblSales, dgvCost, dtblCosts, dgvUnrealProf, dtblUnrealProf, dgvDTA, dtblDTA, cboTaxRateCategory, dgvDisp, dtblDisp)
+                        End If
+                        frmDisp.Close()
+                        frmDisp.Dispose()
+                        frmDisp = Nothing
                     End If
                 End If
             End With
