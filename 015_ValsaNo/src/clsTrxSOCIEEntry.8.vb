@@ -10,8 +10,8 @@ Partial Public Class clsTrxSOCIEEntry : Inherits clsData
 
 
     ''' <summary>
-    ''' Loads the transfer lines of the selected period into the lower grid. Any error is swallowed
-    ''' with no message, and no line sets the return value, so callers always get False.
+    ''' Loads the transfer lines of the selected period into the lower grid. Any error is passed
+    ''' to the error handler, and no line sets the return value, so callers always get False.
     ''' </summary>
     Public Function gf_RetrieveSOCIETrfBottom(ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, _
                                                 ByRef cboPeriod As FMerge_LookUp, ByRef cboSubCategory As FMerge_LookUp, _
@@ -28,7 +28,7 @@ Partial Public Class clsTrxSOCIEEntry : Inherits clsData
             Dim sErrorMsg As String = ""
 
             ' Every parameter is typed Int, so each lookup value has to convert to an integer.
-            ' Otherwise assigning it or running the procedure throws, and the catch below hides
+            ' Otherwise assigning it or running the procedure throws, and the catch below reports
             ' that.
             spGroupId = New SqlParameter("@FinGroup", SqlDbType.Int)
             spSubGroup = New SqlParameter("@SubGroupCode", SqlDbType.Int)
@@ -48,10 +48,11 @@ Partial Public Class clsTrxSOCIEEntry : Inherits clsData
              spEntity, spPeriod, spSOCIESubCategoryCode)
 
             Try
-                ' If clearing fails, the error is ignored and loading carries on.
+                ' If clearing fails, the error is passed on and ends the load through the outer
+                ' handler.
                 dgvTransferBottom.Rows.Clear()
             Catch ex As Exception
-
+                Throw
             End Try
 
             With dsSOCIE
@@ -87,7 +88,7 @@ Partial Public Class clsTrxSOCIEEntry : Inherits clsData
 
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, blnShowMsg:=True)
         End Try
 
     End Function
@@ -186,6 +187,7 @@ Partial Public Class clsTrxSOCIEEntry : Inherits clsData
             dsSQL.Dispose()
 
             dsSQL = gf_NewExecuteDataset(sSQL)
+            dgvOCITranx.Rows.Clear()
 
             With dsSQL
 
@@ -194,8 +196,8 @@ Partial Public Class clsTrxSOCIEEntry : Inherits clsData
                     With .Tables(0)
                         If .Rows.Count > 0 Then
 
-                            ' Unlike the other three grids, this one is not cleared here, so the
-                            ' index-based fill assumes the caller passes it in empty.
+                            ' Like the other three grids, this one is cleared above, so the
+                            ' index-based fill starts from an empty grid.
                             dgvOCITranx.Rows.Add(.Rows.Count)
 
                             For i = 0 To .Rows.Count - 1
