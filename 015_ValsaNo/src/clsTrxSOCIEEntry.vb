@@ -153,10 +153,11 @@ Partial Public Class clsTrxSOCIEEntry
 
             ' The five entry grids are set up through the other overload.
             gf_IntializeForm(dgvOCITranx, dgvSOCIETranx, dgvPYAdj, dgvTransferTop, dgvTransferBottom)
-            dgvSummary.dgvData.ResumeLayout()
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+        Finally
+            dgvSummary.dgvData.ResumeLayout()
         End Try
     End Function
 
