@@ -423,8 +423,13 @@ Public Class clsTrxSOCIEEntryBatch
                 strSP = "Finproc_Trx_SOCIE_Batch_MainInsert"
 
                 'Parse value
-                prmSubGroupCode.Value = cboGroup.Text("Fin_Entity_Main_Code")
-                prmEntityCode.Value = cboEntity.Text("Fin_Entity_Main_Code")
+                If cboGroup.Text <> "" Then
+                    prmSubGroupCode.Value = cboGroup.Text("Fin_Entity_Main_Code")
+                    prmEntityCode.Value = 0
+                Else
+                    prmSubGroupCode.Value = 0
+                    prmEntityCode.Value = cboEntity.Text("Fin_Entity_Main_Code")
+                End If
                 Dim sSplit() As String = cboSOCIETemptSource.Text("EntityCode").Split("|")
                 prmSOCIETemptSourceEntityCode.Value = sSplit(0)
                 ' The second part of the source value is "Yes" or "No", as built by the lookup
