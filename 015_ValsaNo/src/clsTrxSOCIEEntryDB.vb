@@ -78,10 +78,11 @@ Partial Public Class clsTrxSOCIEEntry : Inherits clsData
 
             'Clear rows and column
             Try
-                ' A failure while clearing this grid is swallowed and loading carries on. A clear
-                ' failure on the other grids instead ends the load through the outer handler.
+                ' A failure while clearing this grid is passed on and ends the load through the
+                ' outer handler, as a clear failure on the other grids does.
                 dgvOCITranx.Rows.Clear()
             Catch ex As Exception
+                Throw
             End Try
 
             'Populate Transaction data
