@@ -258,7 +258,8 @@ Public Class clsTrxSOPLInvtAdj
                 End If
             End With
         Catch ex As Exception
-            ' Errors here are swallowed without a message, and the caller ignores the result.
+            ' Errors here are reported to the user, and False is returned.
+            gclsError.gf_ErrorHandler(ex)
             gf_RetrieveRecord = False
         End Try
     End Function
@@ -583,8 +584,8 @@ Public Class clsTrxSOPLInvtAdj
             If sFinCode = "" Then
                 iFinCode = 0
             Else
-                ' A non-numeric code throws here. The catch then returns False, which the caller
-                ' reports as an existing journal number.
+                ' A non-numeric code throws here. The catch then passes the error on to the
+                ' caller's error handler.
                 iFinCode = sFinCode
             End If
 
@@ -609,7 +610,7 @@ Public Class clsTrxSOPLInvtAdj
 
 
         Catch ex As Exception
-            gf_Validate = False
+            Throw
         End Try
     End Function
 
@@ -637,9 +638,9 @@ Public Class clsTrxSOPLInvtAdj
             DataSet = New DataSet
 
             sSQL = "SELECT Fin_Period_Code" & _
-                  " FROM Trx_Journal_Main A WITH (NOLOCK) INNER JOIN M_Period B WITH (NOLOCK) ON " & _
+                  " FROM Trx_SOPLInvtAdj_Main A WITH (NOLOCK) INNER JOIN M_Period B WITH (NOLOCK) ON " & _
                   "     JournalDate >= StartDate AND JournalDate <=EndDate AND A.GroupCode = B.GroupCode" & _
-                  " WHERE A.GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND Fin_JournalCode = '" & Replace(sFinCode, "'", "''") & "'"
+                  " WHERE A.GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND Fin_SOPLInvtAdj_Code = '" & Replace(sFinCode, "'", "''") & "'"
 
 
             DataSet = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSQL)
@@ -688,6 +689,7 @@ Public Class clsTrxSOPLInvtAdj
                 ' entry of its own is made. The header row stays in place for the update stored
                 ' procedure to rewrite.
                 If Not gf_DeleteRecord(sFinCode, False, sFormName) Then
+                    FMergeBusiness.clsConnection.gf_RollbackTrans()
                     Return False
                 End If
             End If
@@ -1008,6 +1010,7 @@ Public Class clsTrxSOPLInvtAdj
                 gf_RetrieveExistingRecord(sFinCode, sCurrentJournalNo, sCurrentFiscalYear, sCurrentFiscalPeriod)
 
                 If Not FMergeBusiness.clsExtended.gf_AuditTrialInsert(sFormName, "", "", "", "", "", sCurrentJournalNo, "", "", "", "", sCurrentFiscalYear, sCurrentFiscalPeriod, "", "Delete", True, "") Then
+                    FMergeBusiness.clsConnection.gf_RollbackTrans()
                     gf_DeleteRecord = False
                     Exit Function
                 End If
