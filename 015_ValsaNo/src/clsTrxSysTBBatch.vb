@@ -760,6 +760,7 @@ Public Class clsTrxSysTBBatch
                 sErrorMsg = "No System Trial Balance was found for the selected period."
                 gf_ExcelTemplateValidate(dgvDetail, intDgvRow, 6, sErrorMsg)
                 gf_ExportSystemTB = False
+                clsExtended.gf_KillExcelProcess(oExcel, oBooks)
                 Exit Function
             End If
 
@@ -809,6 +810,7 @@ Public Class clsTrxSysTBBatch
         Catch ex As Exception
             MsgBox(ex.Message)
             gf_ExportSystemTB = False
+            gf_ExcelTemplateValidate(dgvDetail, intDgvRow, 6, ex.Message)
             ' Alerts are turned off before cleanup so Excel does not stop on a save prompt for the
             ' half-formatted workbook.
             oExcel.DisplayAlerts = False
