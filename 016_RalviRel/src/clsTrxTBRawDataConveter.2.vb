@@ -382,6 +382,8 @@ Partial Public Class clsTrxTBRawDataConveter
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
 
     End Function
