@@ -94,6 +94,7 @@ Partial Public Class clsTrxTBRawDataConveter
                     For j As Integer = 0 To .Rows.Count - 1
 
                         With .Rows(j)
+                          Try
 
                             If .Cells("Select").Value = True Then
 
@@ -512,6 +513,13 @@ Partial Public Class clsTrxTBRawDataConveter
                                 End If
 
                             End If
+                          Catch ex As Exception
+                            .Cells("Status").Value = ex.Message
+                            .Cells("Status").Style.BackColor = Color.Red
+                            .Cells("Progress").Value = 0
+                            System.Windows.Forms.Application.DoEvents()
+                            bReturnValue = False
+                          End Try
                         End With
                     Next
 
@@ -521,7 +529,7 @@ Partial Public Class clsTrxTBRawDataConveter
             End With
 
         Catch ex As Exception
-            ' An exception stops all remaining rows, and the function returns False.
+            ' An exception outside a row's processing stops all remaining rows, and the function returns False.
             bReturnValue = False
         End Try
 
@@ -601,8 +609,7 @@ Partial Public Class clsTrxTBRawDataConveter
     ''' <summary>
     ''' Every setup check runs, not just the first failing one, so each missing account shows its
     ''' own dialog. This overload is called once per selected row, so the dialogs repeat for every
-    ''' entity. An exception is swallowed: the result is False if it is thrown before the True
-    ''' assignment, otherwise the last value assigned.
+    ''' entity. An exception makes the result False.
     ''' </summary>
     Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
                                  ByRef cboPeriod As DrateTix.FMerge_LookUp, _
@@ -647,6 +654,7 @@ Partial Public Class clsTrxTBRawDataConveter
             End If
 
         Catch ex As Exception
+            gf_Validate = False
 
         End Try
 
