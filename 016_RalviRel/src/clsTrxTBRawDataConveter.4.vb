@@ -333,7 +333,10 @@ Skip:
                 Else
                     NewWorkBook.Save()
                 End If
+                gf_CreateTempFile = True
             Catch ex As Exception
+                gf_CreateTempFile = False
+                gclsError.gf_ErrorHandler(ex, True)
                 gf_KillExcelProcess(NewXLApp, NewWorkBook)
             End Try
 
