@@ -215,6 +215,7 @@ Partial Public Class clsTrxTBRawDataConveter
         Finally
             olecmd.Dispose()
             olecon.Close()
+            olecon_header.Close()
         End Try
 
         Return bValid
