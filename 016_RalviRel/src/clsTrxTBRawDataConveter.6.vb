@@ -338,6 +338,7 @@ Partial Public Class clsTrxTBRawDataConveter
             Return gf_TBValidation
         Catch ex As Exception
             gf_TBValidation = False
+            gclsError.gf_ErrorHandler(ex, True)
             Exit Function
         End Try
     End Function
