@@ -21,8 +21,8 @@ Partial Public Class clsTrxTBRawDataConveter
             dtbCheckCOACode.Columns.Add("Description", GetType(String))
             Dim iMissCOACount As Integer = 0
             Dim dsMap As DataSet = New DataSet
-            ' If the map query fails, dsMap stays an empty DataSet with no tables, so every
-            ' imported row is then treated as missing.
+            ' If the map query fails, the error is raised here and the whole check returns
+            ' False.
             gf_RetrieveTBValidation(dsMap, sEntityCode)
             With TBDataset.Tables(0)
                 For i = 0 To .Rows.Count - 1
@@ -117,7 +117,7 @@ Partial Public Class clsTrxTBRawDataConveter
             sql = "SELECT * FROM Trx_COAMap WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "'" & " AND EntityCode = '" & Replace(sEntityCode, "'", "''") & "'"
             dsMap = gf_ExecuteDataset(sql)
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
