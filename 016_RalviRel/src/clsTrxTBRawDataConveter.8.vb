@@ -153,6 +153,7 @@ Partial Public Class clsTrxTBRawDataConveter
                                     For i = 0 To .Rows.Count - 1
 
                                         iFound = 0
+                                        iRowFound = 0
                                         dblAcqDebit = 0
                                         dblAcqCredit = 0
                                         ' The figures are rounded to 2 decimals, so differences
