@@ -516,6 +516,8 @@ Public Class clsTrxTBRawDataEntry
                                             sChildSum, sChildSame, sChildSumIF, cboEntity.Text, sPrimaryCode, sOldData _
                                             , sNewData, "", sRemark, sFinDate, bnlMoveNext, sNextStep)
                     If bnlResult = False Then
+                        Call gclsError.gf_ErrorHandler("ErrorOccur", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
+                        clsConnection.gf_RollbackTrans()
                         gf_SaveRecord = False
                         Exit Function
                     End If
@@ -2207,7 +2209,7 @@ Public Class clsTrxTBRawDataEntry
                         "     A.Fin_COA_Code = B.Fin_COA_Code " & _
                         "WHERE Fin_TBRawData_Import_Code = '" & Replace(sFinCode, "'", "''") & "' ORDER BY CAST(COA_Code AS NUMERIC(22,0))"
             ds = clsConnection.gf_NewExecuteDataset(strSql)
-            drEquityTBDataRow = ds.Tables(0).Select("Forex_Debit<>0 or Forex_Credit<>0", "COA_Code")
+            drEquityTBDataRow = ds.Tables(0).Select("Forex_Debit<>0 or Forex_Credit<>0")
             dgvTBForexImported.Rows.Clear()
             If drEquityTBDataRow.Length > 0 Then
                 dgvTBForexImported.SuspendLayout()
@@ -2262,7 +2264,7 @@ Public Class clsTrxTBRawDataEntry
                         "WHERE Fin_TBRawData_Import_Code = '" & Replace(sFinCode, "'", "''") & "' ORDER BY CAST(COA_Code AS NUMERIC(22,0))"
             ds = clsConnection.gf_NewExecuteDataset(strSql)
             ' Rows with Fin_COA_Code 0 are left out.
-            drEquityTBDataRow = ds.Tables(0).Select("Fin_COA_Code <>0", "COA_Code")
+            drEquityTBDataRow = ds.Tables(0).Select("Fin_COA_Code <>0")
             dgvTBForex.Rows.Clear()
             If drEquityTBDataRow.Length > 0 Then
                 dgvTBForex.SuspendLayout()
