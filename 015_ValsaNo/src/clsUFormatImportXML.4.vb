@@ -325,9 +325,9 @@ Partial Public Class clsUFormatImportXML
                     If drTemp.Length = 0 Then
                         Dim dr As DataRow = .NewRow
 
-                        ' The new key is the current row count. For example, with 10 existing rows
-                        ' it gets 10.
-                        dr.Item("Fin_COA_LevelOne_Code") = .Rows.Count
+                        ' The new key is one above the highest existing key. For example, with
+                        ' keys 0 to 9 it gets 10.
+                        dr.Item("Fin_COA_LevelOne_Code") = CInt(clsExtended.IsDBNumberNull(.Compute("MAX(Fin_COA_LevelOne_Code)", ""))) + 1
                         ' GroupCode is taken from the first M_GroupProfile row, so that table must
                         ' have one.
                         dr.Item("GroupCode") = lDataset.Tables(lDataset.Tables.IndexOf("M_GroupProfile")).Rows(0).Item("GroupCode")
