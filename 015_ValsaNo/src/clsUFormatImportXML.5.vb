@@ -141,6 +141,7 @@ Partial Public Class clsUFormatImportXML
             ' Each table is created and then loaded at once. Whether gf_BulkCopy fills every
             ' column depends on how it matches the DataTable's columns to these.
             If pclsImport.gf_BulkCopy("M_GroupProfile_Restore", M_GroupProfile) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -148,6 +149,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE M_GroupProfile_Extra_Restore(GroupCode Fin_Code_Int NULL, DisSegIndustry Fin_Code_Int NULL, UnallocatedIndustry Fin_Code_Int NULL, UnclassifiedIndustry Fin_Code_Int NULL, AdjustmentIndustry Fin_Code_Int NULL, DisSegCountry Fin_Code_Int NULL, UnallocatedCountry Fin_Code_Int NULL, UnclassifiedCountry Fin_Code_Int NULL, AdjustmentCountry Fin_Code_Int NULL, Fin_UpdateTimeStamp timestamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("M_GroupProfile_Extra_Restore", M_GroupProfile_Extra) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -155,6 +157,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE M_Entity_Main_Restore(Fin_Entity_Main_Code Fin_Code_Int NULL, Group_Code Fin_Code_Int NULL, SubGroup_Code Fin_Code_Int NULL, EntityCode Fin_Code_Int NULL, Description Fin_Description NULL, Short_Description Fin_Description NULL, IsGroup BIT NULL, Fin_CurrencyCode Fin_Code_Int NULL, ParValue Fin_Value NULL, CustomerLocation Fin_Code_Int NULL, CustomerAssets Fin_Code_Int NULL, BusinessSegment Fin_Code_Int NULL, ImmediateHolding DECIMAL(22,12) NULL, IntermediateHolding DECIMAL(22,12) NULL, UltimateHolding decimal(22,12) NULL, LoginId Fin_Code_Int NULL, Fin_UpdateTimeStamp TimeStamp NULL, ShowDetail BIT NULL, WeightedPLCompute BIT NULL, EntityFrontCode Fin_Code_NvarChar NULL, DefaultSegmentJEAsso BIT NULL, AssoSegmentSOFP Fin_Code_Int NULL, AssoSegmentSOPL Fin_Code_Int NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("M_Entity_Main_Restore", M_Entity_Main) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -162,6 +165,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE Trx_Entity_History_Restore(EntityHistoryCode Fin_Code_Int NULL, Fin_Entity_Main_Code Fin_Code_Int NULL, EntityTypeCode Fin_Code_Int NULL, Imediate_Holding_Company_Code Fin_Code_Int NULL, NoOfSharePurchased Fin_Value NULL, TrxDate datetime NULL, EndDate datetime NULL, LoginId Fin_Code_Int NULL, Fin_UpdateTimeStamp timestamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("Trx_Entity_History_Restore", Trx_Entity_History) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -169,6 +173,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE M_Entity_TotalShareIssued_Restore(EntityTotalShared Fin_Code_Int NULL, Fin_Entity_Main_Code Fin_Code_Int NULL, TotalShareIssued Fin_Value NULL, TrxDate datetime NULL, LoginId Fin_Code_Int NULL, Fin_UpdateTimeStamp timestamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("M_Entity_TotalShareIssued_Restore", M_Entity_TotalShareIssued) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -176,6 +181,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE M_Entity_Details_Industries_Restore(Fin_Entity_Main_Code Fin_Code_Int NULL, Fin_IndustriesCode Fin_Code_Int NULL, Fin_UpdateTimeStamp timestamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("M_Entity_Details_Industries_Restore", M_Entity_Details_Industries) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -183,6 +189,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE M_Entity_Details_Country_Location_Restore(Fin_Entity_Main_Code Fin_Code_Int NULL, Fin_CountryCode Fin_Code_Int NULL, Fin_UpdateTimeStamp timestamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("M_Entity_Details_Country_Location_Restore", M_Entity_Details_Country_Location) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -190,6 +197,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE M_Entity_Details_Country_Assets_Restore(Fin_Entity_Main_Code Fin_Code_Int NULL, Fin_CountryCode Fin_Code_Int NULL, Fin_UpdateTimeStamp timestamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("M_Entity_Details_Country_Assets_Restore", M_Entity_Details_Country_Assets) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -197,6 +205,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE M_Period_Restore(Fin_Period_Code Fin_Code_Int NULL, Fin_Quater_Code Fin_Code_Int NULL, Fin_Year_Code Fin_Code_Int NULL, GroupCode Fin_Code_Int NULL, FiscalPeriod Fin_Code_NvarChar NULL, StartDate datetime NULL, EndDate datetime NULL, Fin_UpdateTimeStamp TimeStamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("M_Period_Restore", M_Period) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -204,6 +213,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE M_COA_LevelFour_Restore(Fin_COA_Code Fin_Code_Int NULL, GroupCode Fin_Code_Int NULL, COA_Code Fin_Description NULL, Description Fin_Description NULL, Fin_COA_LevelThree_Code Fin_Code_Int NULL, Fin_SubCategoryCode Fin_Code_Int NULL, Fin_CashFlowCode Fin_Code_Int NULL, Schedule_Nine BIT NULL, Fin_AccountTypeCode Fin_Code_Int NULL, Remarks Fin_Description NULL, LoginId Fin_Code_Int NULL, Fin_UpdateTimeStamp TimeStamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("M_COA_LevelFour_Restore", M_COA_LevelFour) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -211,6 +221,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE M_Segmentation_Restore(Fin_SegmentationCode Fin_Code_Int NULL, GroupCode Fin_Code_Int NULL, Fin_AccountTypeCode Fin_Code_Int NULL, BusinessSegment bit NULL, CustomerLocation bit NULL, CustomerAssets bit NULL, Fin_UpdateTimeStamp timestamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("M_Segmentation_Restore", M_Segmentation) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -218,6 +229,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE M_AccountType_Restore(Fin_AccountTypeCode Fin_Code_Int NULL, GroupCode Fin_Code_Int NULL, AccountTypeCode Fin_Code_NvarChar NULL, Description Fin_Description NULL, Fin_Type Fin_Code_NvarChar NULL, Primary_Segment Fin_Description NULL, Secondary_Segment Fin_Code_NvarChar NULL, Fin_UpdateTimeStamp timestamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("M_AccountType_Restore", M_AccountType) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -225,6 +237,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE M_Industries_Restore(Fin_IndustriesCode Fin_Code_Int NULL, GroupCode Fin_Code_Int NULL, IndustriesCode Fin_Code_NvarChar NULL, Description Fin_Description NULL, LoginId Fin_Code_Int NULL, Fin_UpdateTimeStamp TimeStamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("M_Industries_Restore", M_Industries) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -232,6 +245,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE Trx_COAImport_TB_Restore(Fin_Import_Trx_Code Fin_Code_Int NULL, GroupCode Fin_Code_Int NULL, SubGroupCode Fin_Code_Int NULL, EntityCode Fin_Code_Int NULL, AccSource Fin_Description NULL, Description Fin_Description NULL, LoginId Fin_Code_Int NULL, Fin_UpdateTimeStamp timestamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("Trx_COAImport_TB_Restore", Trx_COAImport_TB) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -239,6 +253,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE Trx_COAMap_Restore(COAMap_Code Fin_Code_Int NULL, GroupCode Fin_Code_Int NULL, SubGroupCode Fin_Code_Int NULL, EntityCode Fin_Code_Int NULL, AccSource Fin_Description NULL, Fin_COA_Code Fin_Code_Int NULL, Fin_AccountTypeCode Fin_Code_Int NULL, Fin_COA_LevelOne_Code Fin_Code_Int NULL, Fin_UpdateTimeStamp TimeStamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("Trx_COAMap_Restore", Trx_COAMap) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -246,6 +261,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE Trx_COAMap_Details_Industries_Restore(COAMap_Code Fin_Code_Int NULL, Fin_IndustriesCode Fin_Code_Int NULL, Inactive bit NULL, Fin_UpdateTimeStamp timestamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("Trx_COAMap_Details_Industries_Restore", Trx_COAMap_Details_Industries) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -253,6 +269,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE Trx_COAMap_Details_Country_Location_Restore(COAMap_Code Fin_Code_Int NULL, Fin_CountryCode Fin_Code_Int NULL, Inactive bit NULL, Fin_UpdateTimeStamp timestamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("Trx_COAMap_Details_Country_Location_Restore", Trx_COAMap_Details_Country_Location) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -260,6 +277,7 @@ Partial Public Class clsUFormatImportXML
             lsSQL = "CREATE TABLE Trx_COAMap_Details_Country_Assets_Restore(COAMap_Code Fin_Code_Int NULL, Fin_CountryCode Fin_Code_Int NULL, Inactive bit NULL, Fin_UpdateTimeStamp timestamp NULL)"
             clsConnection.gf_ExecuteDataset(lsSQL)
             If pclsImport.gf_BulkCopy("Trx_COAMap_Details_Country_Assets_Restore", Trx_COAMap_Details_Country_Assets) = False Then
+                ls_DropRestoreTables(lsSQLCheck)
                 gf_EffectiveCOA_FirstData = False
                 Exit Function
             End If
@@ -524,6 +542,14 @@ Partial Public Class clsUFormatImportXML
         End Try
 
     End Function
+
+    ''' <summary>
+    ''' Drops the restore tables named by the given check query and resets the import status to 0.
+    ''' </summary>
+    Private Sub ls_DropRestoreTables(ByVal sSQLCheck As String)
+        pclsImport.gf_DropData(clsConnection.gf_ExecuteDataset(sSQLCheck))
+        pclsImport.gf_ChangeStatus(0)
+    End Sub
 
     ''' <summary>
     ''' Removes the named table from the dataset when present. A name that is absent is not an error
