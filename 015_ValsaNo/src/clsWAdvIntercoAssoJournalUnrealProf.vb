@@ -157,7 +157,7 @@ Public Class clsWAdvIntercoAssoJournalUnrealProf
             End If
 
             ' Assign the Deal Entity code and Data Scope value 
-            If Not sDealEntity = "0" Then
+            If Not sDealEntity = "0" AndAlso Not Trim(sDealEntity) = "" Then
                 Dim sDealEntityArr() As String
                 sDealEntityArr = Split(Trim(sDealEntity), "|")
                 If sDealEntityArr.Length > 0 Then
@@ -200,9 +200,9 @@ Public Class clsWAdvIntercoAssoJournalUnrealProf
             End If
 
         Catch ex As Exception
-            ' Any failure returns Nothing and shows no error; the caller then fails on dsResult
-            ' and reports through its own error handler.
-            Return Nothing
+            ' Any failure is passed up to the caller, which reports it through its own error
+            ' handler.
+            Throw
         End Try
     End Function
 
@@ -219,8 +219,8 @@ Public Class clsWAdvIntercoAssoJournalUnrealProf
                                      ByRef cboEntityB As FMerge_LookUp) As Boolean
         Try
 
-            ' Replaced by the result of the report function; that result is Nothing if the fetch
-            ' failed.
+            ' Replaced by the result of the report function; a failed fetch is passed on to the
+            ' handler below.
             Dim dsResult As New DataSet
 
             ' Send the control with the dataset to the function to process the data accordingly
