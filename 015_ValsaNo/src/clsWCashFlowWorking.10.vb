@@ -35,8 +35,8 @@ Partial Public Class clsWCashFlowWorking
         Dim dblForexAmt As Double
         Dim dblEquityForexAmt As Double
 
-        ' Any error leaves the grid with the rows filled before the failure, and nothing is
-        ' reported to the caller. The grid was cleared first, so a failed load never mixes old and
+        ' Any error leaves the grid with the rows filled before the failure, and the error is
+        ' shown to the user. The grid was cleared first, so a failed load never mixes old and
         ' new rows.
         Try
 
@@ -172,6 +172,7 @@ Partial Public Class clsWCashFlowWorking
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
 
@@ -264,6 +265,7 @@ Partial Public Class clsWCashFlowWorking
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
 
@@ -397,6 +399,7 @@ Partial Public Class clsWCashFlowWorking
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
 
@@ -542,6 +545,7 @@ Partial Public Class clsWCashFlowWorking
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
 
