@@ -87,6 +87,7 @@ Partial Public Class clsWCashFlowWorking
             ' becomes 4.
             dblExchangeDiff = Math.Round(dblExchangeDiff)
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -168,6 +169,7 @@ Partial Public Class clsWCashFlowWorking
             ' Rounding halves to the even number here too, the same as the non-equity difference.
             dblExchangeDiff = Math.Round(dblExchangeDiff)
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
@@ -287,7 +289,7 @@ Partial Public Class clsWCashFlowWorking
                                 End If
                                 If blnCheckEquityRate = True Then
                                     blnResult = pclsTrxCashFlowExtraEntry.gf_ValidatedEquitySubCat(cboSubCat.Text("Fin_SubCategoryCode"))
-                                    If blnCheckEquityRate = True Then
+                                    If blnResult = True Then
                                         If IsDBNumberNull(.Rows(iCount).Cells("EquityRate").Value) = 0 Then
                                             .Rows(iCount).Cells("EquityRate").ErrorText = clsError.resourcesError.GetString("ErrExchangeRate")
                                             iErrCtr += 1
