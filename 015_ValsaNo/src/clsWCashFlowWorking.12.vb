@@ -485,10 +485,11 @@ Partial Public Class clsWCashFlowWorking
                     Next
                 End If
             End With
-            ' On an exception, the box keeps whatever partial net it held at that point and no
-            ' error is shown.
+            ' On an exception, the box keeps whatever partial net it held at that point and the
+            ' error is reported through the shared handler.
             txtNumberBox.Text = FormatNumber(IsDBNumberNull((txtNumberBox.Text)), False)
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
