@@ -769,6 +769,8 @@ Partial Public Class clsWCashFlowWorking
 
             End With
 
+            Return True
+
         Catch ex As Exception
 
         End Try
