@@ -21,8 +21,8 @@ Partial Public Class clsWCashFlowWorking
         Try
             sSQLCmd = ""
             Ds = New DataSet
-            ' Reset first so the box shows 0 when no row comes back or any step throws, since the
-            ' Catch below is empty.
+            ' Reset first so the box shows 0 when no row comes back or any step throws; the
+            ' Catch below reports the error to the user.
             txtAdjustedForexManual.Text = "0"
 
             ' A blank group selects entity mode: it reads the entity manual-forex table keyed by
@@ -61,6 +61,7 @@ Partial Public Class clsWCashFlowWorking
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
             Ds = Nothing
         End Try
