@@ -77,6 +77,8 @@ Partial Public Class clsWCashFlowWorking
             Me.ps_InitializeSummaryNCIAcqDisp(dgCFNCIPLTop, dtblNCIAcqDisp, "Amount")
             Me.ps_InitializeSummaryNCIAcqDisp(dgCFNCIPLBottom, dtblNCIAcqDisp, "Amount")
 
+            Return True
+
         Catch ex As Exception
             Return False
         End Try
