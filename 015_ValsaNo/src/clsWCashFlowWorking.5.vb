@@ -297,6 +297,7 @@ Partial Public Class clsWCashFlowWorking
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
