@@ -106,8 +106,11 @@ Partial Public Class clsWCashFlowWorking
                     m_DataTable = Nothing
                 End If
             End With
+            Return True
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+            Return False
         End Try
     End Function
 
@@ -270,17 +273,17 @@ Partial Public Class clsWCashFlowWorking
                     With .Tables(0)
                         If .Rows.Count > 0 Then
                             ' Only the first row is used if the group and COA code match more than
-                            ' one row. A DBNull here fails the conversion to String, so the catch
-                            ' below returns an empty string.
-                            pf_RetrieveSubCategoryCode = .Rows(0).Item("Fin_SubCategoryCode")
+                            ' one row. An account with no sub-category gives an empty string.
+                            pf_RetrieveSubCategoryCode = clsExtended.IsDBStrNull(.Rows(0).Item("Fin_SubCategoryCode"))
                         End If
                     End With
                 End If
             End With
         Catch ex As Exception
-            ' The result is an empty string both when no row matches and when the query fails.
-            ' Callers cannot tell these two cases apart.
+            ' The result is an empty string both when no row matches and when the query fails;
+            ' a failure is shown to the user.
             pf_RetrieveSubCategoryCode = ""
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
@@ -368,7 +371,7 @@ Partial Public Class clsWCashFlowWorking
             txtCashFlowSubGroupForex.Text = FormatNumber(clsExtended.IsDBNumberNull(prmCashFlowSubTotal.Value))
 
         Catch ex As Exception
-            'Do Nothing
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -408,10 +411,11 @@ Partial Public Class clsWCashFlowWorking
                     End With
                 End If
             End With
+            Return True
 
         Catch ex As Exception
-            'Do Nothing
-            Return True
+            gclsError.gf_ErrorHandler(ex)
+            Return False
         End Try
     End Function
 
@@ -462,10 +466,11 @@ Partial Public Class clsWCashFlowWorking
                     End With
                 End If
             End With
+            Return True
 
         Catch ex As Exception
-            'Do Nothing
-            Return True
+            gclsError.gf_ErrorHandler(ex)
+            Return False
         End Try
     End Function
 
