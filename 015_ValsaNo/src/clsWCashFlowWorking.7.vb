@@ -201,7 +201,7 @@ Partial Public Class clsWCashFlowWorking
                 gclsError.gf_ErrorHandler("PostSuccess", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
