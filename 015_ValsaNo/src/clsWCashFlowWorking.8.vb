@@ -144,6 +144,7 @@ Partial Public Class clsWCashFlowWorking
             blnRetrieveData = False
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
