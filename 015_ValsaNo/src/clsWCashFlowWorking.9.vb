@@ -19,6 +19,7 @@ Partial Public Class clsWCashFlowWorking
     Public Sub gs_TransferPageButtonClick(ByRef bIsGroupLevel As Boolean, ByRef dgBottom As DrateTix.FMerge_DataGridViewEntry, _
                                               ByRef dgTop As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
                                               ByRef blnRetrieveData As Boolean, ByRef cboSubCategory As DrateTix.FMerge_LookUp, ByRef blnClearData As Boolean)
+        Dim iTopRowCountBefore As Integer = -1
         Try
             Dim ColumnIndex As String = ""
             Dim iDuplicatedRowCount As Integer = 0
@@ -176,6 +177,7 @@ Partial Public Class clsWCashFlowWorking
             '------------------------------------------
             'Transfer to DGVentry
             '------------------------------------------
+            iTopRowCountBefore = dgTop.Rows.Count
             With FromTokenDatable
                 If .Rows.Count > 0 Then
                     For x As Integer = 0 To .Rows.Count - 1
@@ -278,6 +280,12 @@ Partial Public Class clsWCashFlowWorking
             blnRetrieveData = False
 
         Catch ex As Exception
+            If iTopRowCountBefore > 0 Then
+                Do While dgTop.Rows.Count > iTopRowCountBefore
+                    dgTop.Rows.RemoveAt(iTopRowCountBefore - 1)
+                Loop
+            End If
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
