@@ -86,8 +86,8 @@ Partial Public Class clsWCashFlowWorking
     Public Overloads Function gf_IntializeForm(ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As System.Windows.Forms.Label, _
                                      ByRef cboGroup As FMerge_LookUp, ByRef cboEntity As FMerge_LookUp, ByRef cboMainCat As FMerge_LookUp, ByRef cboCashFlowHeader As FMerge_LookUp) As Boolean
 
-        ' Any exception is caught and dropped, so a failure leaves the remaining lookups
-        ' unconfigured without notice.
+        ' Any exception is caught and the function returns False, leaving the remaining lookups
+        ' unconfigured.
         Try
             ' The year type is copied from the shared clsData before the label is set, so the
             ' label shows this value and not the chosen period.
@@ -146,8 +146,9 @@ Partial Public Class clsWCashFlowWorking
             ' The header lookup is disabled, so the user cannot pick a header here.
             cboCashFlowHeader.Enabled = False
 
+            Return True
         Catch ex As Exception
-
+            Return False
         End Try
     End Function
 
