@@ -305,6 +305,7 @@ Partial Public Class clsWCashFlowWorking
                ' code adds appear.
                .AllowUserToAddRows = False
            End With
+           Return True
        Catch ex As Exception
 
        End Try
@@ -343,7 +344,9 @@ Partial Public Class clsWCashFlowWorking
                .RowsDefaultCellStyle.Alignment = Windows.Forms.DataGridViewContentAlignment.NotSet
                .AllowUserToAddRows = False
            End With
+           Return True
        Catch ex As Exception
+           Return False
 
        End Try
    End Function
