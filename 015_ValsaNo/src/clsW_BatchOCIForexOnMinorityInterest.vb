@@ -106,7 +106,7 @@ Public Class clsW_BatchOCIForexOnMinorityInterest
                 .Columns.Insert(7, New DrateTix.FMerge_DataGridViewEntry.FMerge_TextBox)
                 .Columns.Item(7).HeaderText = "Status"
                 .Columns.Item(7).Name = "Status"
-                .Columns.Item(7).Width = Len(.Columns.Item(6).HeaderText) * 20
+                .Columns.Item(7).Width = Len(.Columns.Item(7).HeaderText) * 20
                 .Columns.Item(7).ReadOnly = True
 
                 .Columns.Insert(8, New DataGridViewCheckBoxColumn)
@@ -397,7 +397,8 @@ Public Class clsW_BatchOCIForexOnMinorityInterest
             Return True
 
         Catch ex As Exception
-
+            clsConnection.gf_RollbackTrans()
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
@@ -489,7 +490,7 @@ Public Class clsW_BatchOCIForexOnMinorityInterest
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, False)
         End Try
 
     End Function
