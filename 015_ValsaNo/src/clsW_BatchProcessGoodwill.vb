@@ -63,9 +63,12 @@ Public Class clsW_BatchProcessGoodwill
 
 
             End With
+            gf_IntializeForm = True
 
 
         Catch Ex As Exception
+            gclsError.gf_ErrorHandler(Ex, False)
+            gf_IntializeForm = False
             ' Any error stops the loop, leaving earlier rows filled and later rows untouched.
             Exit Function
         End Try
