@@ -313,7 +313,7 @@ Public Class clsWadvIntercoJournalRevenue
                 ParamEntity.Value = 0
                 ParamIsEntityIsCorporate.Value = False
             End If
-            If sDealEntity <> "0" Then
+            If sDealEntity <> "0" AndAlso Trim(sDealEntity) <> "" Then
                 arrEntity = Split(Trim(sDealEntity), "|")
                 If arrEntity.Length > 0 Then
                     ParamDealEntity.Value = arrEntity(0)
@@ -341,7 +341,7 @@ Public Class clsWadvIntercoJournalRevenue
                 gf_ProcessReport = FMergeBusiness.clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_AdvInterco_Details", ParamGroupCode, ParamAdvIntercoCode, ParamEntity, ParamDealEntity, ParamPeriod, ParamIsJournal, ParamTracehold, ParamIsCallFromOther, ParamIsEntityIsCorporate, ParamDealEntityIsCorporate, ParamiLevel)
             End If
         Catch ex As Exception
-            gf_ProcessReport = Nothing
+            Throw
         End Try
     End Function
     Public Function gf_Generate_Journal(ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, _
@@ -524,7 +524,7 @@ Public Class clsWadvIntercoJournalRevenue
                 ParamEntity.Value = 0
                 ParamIsEntityIsCorporate.Value = False
             End If
-            If sDealEntity <> "0" Then
+            If sDealEntity <> "0" AndAlso Trim(sDealEntity) <> "" Then
                 arrEntity = Split(Trim(sDealEntity), "|")
                 If arrEntity.Length > 0 Then
                     ParamDealEntity.Value = arrEntity(0)
@@ -552,7 +552,7 @@ Public Class clsWadvIntercoJournalRevenue
                 gf_ProcessUnrealisedProfitReport = FMergeBusiness.clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_AdvInterco_UnrealProfit_Details", ParamGroupCode, ParamAdvIntercoCode, ParamEntity, ParamDealEntity, ParamPeriod, ParamIsJournal, ParamRetrieveNCIPercentage, ParamIsCallFromOther, ParamIsJournalReport, ParamIsEntityIsCorporate, ParamDealEntityIsCorporate)
             End If
         Catch ex As Exception
-            gf_ProcessUnrealisedProfitReport = Nothing
+            Throw
         End Try
     End Function
     Public Function gf_Generate_UnrealProf_Journal(ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, _
