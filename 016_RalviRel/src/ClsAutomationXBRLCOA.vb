@@ -115,6 +115,7 @@ Public Class clsAutomationXBRLCOA
             'Initially check whether selected template file is opened or not
             If Not clsExtended.gf_ValidateExcelFileIsOpen(lEngineFilePath, strErrMsg) Then
                 gclsError.gf_ErrorHandler(strErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(lobjExcelApp, lobjExcelWorkBook)
                 bResult = False
                 Exit Try
             End If
@@ -237,7 +238,7 @@ Public Class clsAutomationXBRLCOA
 
             dtblErrorMessage.Rows.Clear()
 
-            Call gf_ValidatedImportXBRLCOALinkageExcel(sFin_XBRL_Set_Code, _
+            bResult = gf_ValidatedImportXBRLCOALinkageExcel(sFin_XBRL_Set_Code, _
                                           lDSXBRLLinkageMain, _
                                           dtblErrorMessage, _
                                           dtblXBRLLinkageMain, _
@@ -246,7 +247,7 @@ Public Class clsAutomationXBRLCOA
             ProgressBar.Increment(15)
             Application.DoEvents()
 
-            Call gf_ValidatedImportXBRLExceptionRowExcel(sFin_XBRL_Set_Code, _
+            bResult = bResult And gf_ValidatedImportXBRLExceptionRowExcel(sFin_XBRL_Set_Code, _
                                          "1,2", _
                                          lDSXBRLLinkageExceptionRow, _
                                          dtblErrorMessage, _
@@ -268,6 +269,12 @@ Public Class clsAutomationXBRLCOA
             ProgressBar.Increment(3)
             Application.DoEvents()
             dtblErrorMessage.Rows.Clear()
+
+            If Not bResult Then
+                gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                ProgressBar.Value = 0
+                Exit Try
+            End If
 
             If Not chkAllowReimport.Checked Then
                 Dim iImportCount As Integer = 0
@@ -300,6 +307,7 @@ Public Class clsAutomationXBRLCOA
             If Not clsExtended.gf_AuditTrialInsert(sFormName, lEngineFilePath, "", "", "", "", "", "", "", "", "", "", "", "", "Import", True, "") Then
                 gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
+                gf_RollbackTrans()
                 bResult = False
                 Exit Try
             End If
@@ -1728,6 +1736,7 @@ Public Class clsAutomationXBRLCOA
             End With
         Catch ex As Exception
             bResult = False
+            Throw
         End Try
 
         Return bResult
@@ -1774,6 +1783,7 @@ Public Class clsAutomationXBRLCOA
             End With
         Catch ex As Exception
             bResult = False
+            Throw
         End Try
 
         Return bResult
@@ -1819,6 +1829,7 @@ Public Class clsAutomationXBRLCOA
             End With
         Catch ex As Exception
             bResult = False
+            Throw
         End Try
 
         Return bResult
@@ -2064,6 +2075,7 @@ Public Class clsAutomationXBRLCOA
                 End If
             End With
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -3170,6 +3182,7 @@ Public Class clsAutomationXBRLCOA
         Catch ex As Exception
             l_objExcelApp.DisplayAlerts = False
             Call clsExtended.gf_KillExcelProcess(l_objExcelApp, l_objExcelWKB)
+            Throw
         End Try
 
     End Function
