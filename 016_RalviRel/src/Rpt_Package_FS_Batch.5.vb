@@ -188,13 +188,14 @@ Partial Public Class Rpt_Package_FS_Batch
             With pclsRptPackageFSBatch
                 If pclsRptPackageCommon.gf_ValidateUserSecurities(True, "RptPackageFS") = False Then Exit Sub
                 If .gf_Validate(objError, Me, "Save") = False Then Exit Sub
-                ' The form closes only when gf_SaveRecord returns True. Any exception is discarded
+                ' The form closes only when gf_SaveRecord returns True. Any exception is reported
                 ' and leaves the form open.
                 If .gf_SaveRecord(Me) = True Then
                     Me.Close()
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
 
@@ -219,6 +220,7 @@ Partial Public Class Rpt_Package_FS_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
 
