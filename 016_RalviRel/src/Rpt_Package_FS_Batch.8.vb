@@ -188,6 +188,7 @@ Partial Public Class Rpt_Package_FS_Batch
         cboFromPeriod14.Text = ""
         cboFromPeriod14.Enabled = False
         cboToYear14.ReturnID(clsData.CurrentYear, "FiscalYear")
+        JrCOAcboYearTextChangedDetail(cboToYear14, cboToPeriod14, False)
         cboToPeriod14.Enabled = True
         cboAgrGroup14.Text = ""
         cboAgrGroup14.Enabled = True
@@ -704,8 +705,8 @@ Partial Public Class Rpt_Package_FS_Batch
     End Sub
 
     ''' <summary>
-    ''' Also handles year-to-quarter and multiple-quarter. Only plain quarterly analysis sets
-    ''' compare here, and no else branch clears it for the other two.
+    ''' Also handles year-to-quarter and multiple-quarter. Only plain quarterly analysis turns
+    ''' compare on; the other two turn it off.
     ''' </summary>
     Private Sub rdAnalysisQuarterly7_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdAnalysisQuarterly7.CheckedChanged, rdYearToQuarter7.CheckedChanged, rdMultipleQuarterly7.CheckedChanged
         objError.Clear()
@@ -719,6 +720,9 @@ Partial Public Class Rpt_Package_FS_Batch
             rdCommonEvent()
             If rdObj.Name = "rdAnalysisQuarterly7" Then
                 chkCompare7.Checked = True
+                chkCompare7.Enabled = False
+            Else
+                chkCompare7.Checked = False
                 chkCompare7.Enabled = False
             End If
         Else
