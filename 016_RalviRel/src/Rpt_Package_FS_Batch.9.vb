@@ -90,7 +90,7 @@ Partial Public Class Rpt_Package_FS_Batch
         If cboGroup.Text.Trim = "" And cboEntity.Text.Trim = "" Then
             cboEntity.Enabled = True
             cboGroup.Enabled = True
-        ElseIf cboGroup.Text <> "" Then
+        ElseIf cboGroup.Text.Trim <> "" Then
             cboGroup.Enabled = True
             cboEntity.Enabled = False
         Else
