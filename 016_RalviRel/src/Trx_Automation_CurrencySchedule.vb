@@ -318,13 +318,13 @@ Public Class Trx_Automation_CurrencySchedule
         '-- Validate --
         If pclsAutomationCurrencySchedule.gf_Validate(objError, _
                                     Me.txtDefaultLoc) Then
-            If blnImport Then
+            If blnImport AndAlso Not IO.Directory.Exists(Me.txtDefaultLoc.Text) Then
                 '-- if import get only directory path --
                 drinfo = New IO.FileInfo(Me.txtDefaultLoc.Text)
                 clsData.gf_SetDefaultDir(drinfo.DirectoryName, Me.Name, currentAssemblyFullName)
                 sConsoleDefaultDir = drinfo.DirectoryName
             Else
-                ' In export mode the text box already holds a folder, which is stored as it is.
+                ' Here the text box already holds a folder, which is stored as it is.
                 clsData.gf_SetDefaultDir(Me.txtDefaultLoc.Text, Me.Name, currentAssemblyFullName)
                 sConsoleDefaultDir = Me.txtDefaultLoc.Text
             End If
