@@ -226,6 +226,7 @@ Public Class Trx_COAExtend_Batch
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 
@@ -247,6 +248,7 @@ Public Class Trx_COAExtend_Batch
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 
