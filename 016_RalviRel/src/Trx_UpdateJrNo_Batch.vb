@@ -167,9 +167,10 @@ Public Class Trx_UpdateJrNo_Batch
                                 .Rows(IRow).Cells("Status").Style.BackColor = System.Drawing.Color.LimeGreen
                             Else
                                 ' gf_SaveRecord receives the grid and row index, so it may already
-                                ' have written a status. That status is kept, and the fallback
-                                ' message is used only when both are empty.
-                                If .Rows(IRow).Cells("Status").Value = "" Then
+                                ' have written an error status in LightGoldenrodYellow. That status
+                                ' is kept; otherwise the message or the fallback replaces the
+                                ' progress status.
+                                If .Rows(IRow).Cells("Status").Style.BackColor <> System.Drawing.Color.LightGoldenrodYellow Then
                                     If strMessage = "" Then
                                         strMessage = "An error occurred while updating the " + strJournalTypeID.ToLower + " number"
                                     End If
