@@ -86,7 +86,6 @@ Partial Class W_COAMapping
         Me.Label29 = New System.Windows.Forms.Label
         Me.Label31 = New System.Windows.Forms.Label
         Me.Header1 = New DrateTix.UI.Wizard.Header
-        Me.chkLevelThreeMapping = New System.Windows.Forms.CheckBox
         CType(Me.ErrorProvider, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.WizardStep0.SuspendLayout()
         Me.WizardFormula.SuspendLayout()
@@ -194,11 +193,11 @@ Partial Class W_COAMapping
         'chkLevelThreeMapping
         '
         Me.chkLevelThreeMapping.AutoSize = True
-        Me.chkLevelThreeMapping.Location = New System.Drawing.Point(645, 14)
+        Me.chkLevelThreeMapping.Location = New System.Drawing.Point(673, 15)
         Me.chkLevelThreeMapping.Name = "chkLevelThreeMapping"
-        Me.chkLevelThreeMapping.Size = New System.Drawing.Size(144, 17)
+        Me.chkLevelThreeMapping.Size = New System.Drawing.Size(103, 17)
         Me.chkLevelThreeMapping.TabIndex = 184
-        Me.chkLevelThreeMapping.Text = "Level 3 Mapping Formula"
+        Me.chkLevelThreeMapping.Text = "Level 3 Mapping"
         Me.chkLevelThreeMapping.UseVisualStyleBackColor = True
         '
         'dgvMapFormula
@@ -859,16 +858,6 @@ Partial Class W_COAMapping
         Me.Header1.Size = New System.Drawing.Size(982, 89)
         Me.Header1.TabIndex = 180
         Me.Header1.Title = ""
-        '
-        'chkLevelThreeMapping
-        '
-        Me.chkLevelThreeMapping.AutoSize = True
-        Me.chkLevelThreeMapping.Location = New System.Drawing.Point(673, 15)
-        Me.chkLevelThreeMapping.Name = "chkLevelThreeMapping"
-        Me.chkLevelThreeMapping.Size = New System.Drawing.Size(103, 17)
-        Me.chkLevelThreeMapping.TabIndex = 184
-        Me.chkLevelThreeMapping.Text = "Level 3 Mapping"
-        Me.chkLevelThreeMapping.UseVisualStyleBackColor = True
         '
         'W_COAMapping
         '
