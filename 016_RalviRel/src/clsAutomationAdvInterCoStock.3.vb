@@ -17,7 +17,7 @@ Partial Public Class clsAutomationAdvInterCoStock
                                               ByRef tblErrorLog As DataTable, _
                                               ByRef sOriWsName As String) As Boolean
         ' A column missing from the table, or an unset pclsAutomationEntReference, raises an
-        ' exception. The Catch turns that into False without logging it. Failures logged before
+        ' exception. The Catch traces it and returns False. Failures logged before
         ' the exception stay in tblErrorLog.
         Try
             Dim tblExcelEntity As DataTable
@@ -171,6 +171,7 @@ Partial Public Class clsAutomationAdvInterCoStock
             ' True only if no row logged a failure.
             Return bPassingValidation
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             pf_ImportInvCodeSetupEntityExcelValidation = False
         End Try
     End Function
@@ -310,6 +311,7 @@ Partial Public Class clsAutomationAdvInterCoStock
             End With
             Return bPassingValidation
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             pf_ImportInvCodeSetupJVExcelValidation = False
         End Try
     End Function
