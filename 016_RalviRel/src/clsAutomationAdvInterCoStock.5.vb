@@ -74,6 +74,8 @@ Partial Public Class clsAutomationAdvInterCoStock
                                             sSQLSelect = "Please select inventory code setup code and description within """ & sInvStockCodeWsName & """ worksheet"
                                             Call pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "B", CStr(iRwCnt + 1), sOriWsName, CStr(16), sSQLSelect)
                                             Call pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "C", CStr(iRwCnt + 1), sOriWsName, CStr(16), sSQLSelect)
+                                            gf_ValidatedImportInvCodeSetupEntityExcel = False
+                                            blnIsValidated = False
                                         End If
                                     End If
                                 End If
