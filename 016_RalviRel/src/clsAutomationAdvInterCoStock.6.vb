@@ -62,6 +62,8 @@ Partial Public Class clsAutomationAdvInterCoStock
                                             Dim sMsg As String = "Please select inventory code setup code and description within """ & sInvStockCodeWsName & """ worksheet"
                                             pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "B", CStr(iLoop + 1), sOriWsName, 16, sMsg)
                                             pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "C", CStr(iLoop + 1), sOriWsName, 16, sMsg)
+                                            gf_ValidatedImportInvCodeSetupJVExcel = False
+                                            isValidated = False
                                         End If
                                     End If
                                 End If
@@ -256,6 +258,7 @@ Partial Public Class clsAutomationAdvInterCoStock
 
         Catch ex As Exception
             gf_ValidatedInvStockCode = False
+            Throw
         End Try
     End Function
 
@@ -294,6 +297,7 @@ Partial Public Class clsAutomationAdvInterCoStock
 
         Catch ex As Exception
             gf_ValidatedInvStockCodeDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -332,6 +336,7 @@ Partial Public Class clsAutomationAdvInterCoStock
 
         Catch ex As Exception
             gf_ValidatedInvStockCodeDescDuplicated = False
+            Throw
         End Try
     End Function
 

@@ -371,17 +371,17 @@ Partial Public Class clsAutomationAdvInterCoStock
 
             ' The main sheet must be processed first, because the entity and JV passes below take
             ' the filled tblInvCodeSetup as input.
-            Call gf_ValidatedImportInvCodeSetupExcel(dsMainData, dtErrorWsTable, strInvCodeSetupWsName, tblInvCodeSetup)
+            Dim blnSecondPass As Boolean = gf_ValidatedImportInvCodeSetupExcel(dsMainData, dtErrorWsTable, strInvCodeSetupWsName, tblInvCodeSetup)
 
             ProgressBar.Increment(20)
             Application.DoEvents()
 
-            Call gf_ValidatedImportInvCodeSetupEntityExcel(dsEntityData, dtErrorWsTable, strInvCodeSetup_EntityWsName, strInvCodeSetupWsName, tblInvCodeSetup, tblInvCodeSetupEntity)
+            blnSecondPass = gf_ValidatedImportInvCodeSetupEntityExcel(dsEntityData, dtErrorWsTable, strInvCodeSetup_EntityWsName, strInvCodeSetupWsName, tblInvCodeSetup, tblInvCodeSetupEntity) And blnSecondPass
 
             ProgressBar.Increment(10)
             Application.DoEvents()
 
-            Call gf_ValidatedImportInvCodeSetupJVExcel(dsJVData, dtErrorWsTable, strInvCodeSetup_JVWsName, strInvCodeSetupWsName, tblInvCodeSetup, tblInvCodeSetupJV)
+            blnSecondPass = gf_ValidatedImportInvCodeSetupJVExcel(dsJVData, dtErrorWsTable, strInvCodeSetup_JVWsName, strInvCodeSetupWsName, tblInvCodeSetup, tblInvCodeSetupJV) And blnSecondPass
 
             ProgressBar.Increment(10)
             Application.DoEvents()
@@ -395,6 +395,15 @@ Partial Public Class clsAutomationAdvInterCoStock
                                                                    Me.strInvCodeSetupWsName)
 
                 gclsError.gf_ErrorHandler("Import failed. Please refer to """ & Me.strErrorWsNme & """ worksheet for more information", MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
+                ProgressBar.Value = 0
+                gf_ImportInvStockSetup = False
+                Exit Try
+            End If
+
+            ' A pass stopped by an exception, such as a failed lookup query, logs no row but may
+            ' leave its table partly filled, so nothing is written.
+            If Not blnSecondPass Then
+                gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
                 ProgressBar.Value = 0
                 gf_ImportInvStockSetup = False
                 Exit Try
