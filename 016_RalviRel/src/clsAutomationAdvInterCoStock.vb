@@ -131,6 +131,7 @@ Partial Public Class clsAutomationAdvInterCoStock
         Dim MainRow, JVRow As DataRow()
         Dim EntityRowFilter As DataRow()
         Dim lngReImportExistRecord As Integer
+        Dim blnTransBegun As Boolean = False
         Dim tblInvCodeSetup, tblInvCodeSetupEntity, tblInvCodeSetupJV As DataTable
 
         Try
@@ -180,6 +181,7 @@ Partial Public Class clsAutomationAdvInterCoStock
 
             If FMergeBusiness.clsExtended.gf_ValidateExcelFileIsOpen(objFilePath, strErrMsg) = False Then
                 gclsError.gf_ErrorHandler(strErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
+                FMergeBusiness.clsExtended.gf_KillExcelProcess(objExcel, xlWorkBook)
                 gf_ImportInvStockSetup = False
                 Exit Try
             End If
@@ -438,6 +440,7 @@ Partial Public Class clsAutomationAdvInterCoStock
             ' The audit entry and the stock codes are written in one transaction. A failure in
             ' either one rolls back both, and commit happens only after both succeed.
             FMergeBusiness.clsConnection.gf_BeginTrans()
+            blnTransBegun = True
 
             ' The audit row records the form name, the file path and the action "Import".
             If Not FMergeBusiness.clsExtended.gf_AuditTrialInsert(sFormName, objFilePath, "", "", "", "", "", "", "", "", "", "", "", "", "Import", True, "") Then
@@ -459,11 +462,15 @@ Partial Public Class clsAutomationAdvInterCoStock
             End If
 
             FMergeBusiness.clsConnection.gf_CommitTrans()
+            blnTransBegun = False
 
             ProgressBar.Increment(8)
             Application.DoEvents()
 
         Catch ex As Exception
+            If blnTransBegun Then
+                FMergeBusiness.clsConnection.gf_RollbackTrans()
+            End If
             gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
             FMergeBusiness.clsExtended.gf_KillExcelProcess(objExcel, xlWorkBook)
             gf_ImportInvStockSetup = False
