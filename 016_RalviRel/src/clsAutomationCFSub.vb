@@ -153,6 +153,7 @@ Public Class clsAutomationCFSub
 
             If gf_ValidateExcelFileIsOpen(strImportFilePath, strError) = False Then
                 gclsError.gf_ErrorHandler(strError, , , True)
+                gf_KillExcelProcess(objExcel, objWorkBook)
                 gf_ImportCFSubCat = False
                 Exit Try
             End If
@@ -752,7 +753,10 @@ Public Class clsAutomationCFSub
             End If
 
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             strReportSubTitle = ""
 
@@ -1000,6 +1004,7 @@ Public Class clsAutomationCFSub
             objExcel.DisplayAlerts = False
 
             gf_KillExcelProcess(objExcel, objWorkBook)
+            Throw
         End Try
 
     End Function
