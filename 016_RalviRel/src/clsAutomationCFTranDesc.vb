@@ -194,6 +194,7 @@ Public Class clsAutomationCFTranDesc
             ' interop and later rewrites it.
             If FMergeBusiness.clsExtended.gf_ValidateExcelFileIsOpen(strFilePath, strError) = False Then
                 gclsError.gf_ErrorHandler(CType(strError, String), MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                FMergeBusiness.clsExtended.gf_KillExcelProcess(ExcelApp, ExcelWorkBook)
                 gf_ImportCFTranDesc = False
                 Exit Function
             End If
@@ -1496,6 +1497,7 @@ Public Class clsAutomationCFTranDesc
                         ' Description, header, interco setting and the insert/update choice all
                         ' come from the first row collected for the code. The detail loop below
                         ' then walks every row for that code.
+                        sLogDesc2 = ""
                         sFinHeaderCode = FMergeBusiness.clsExtended.IsDBStrNull(drCFTran(0).Item("Fin_TransactionHeaderCode"))
                         If sFinHeaderCode = "" Then
                             sStoredProcedure = "Finproc_M_CashFlow_TransactionHeaderInsert" 'Insert
@@ -1546,7 +1548,7 @@ Public Class clsAutomationCFTranDesc
                             ' After an insert, the output parameter holds the new key. It is
                             ' copied into prmFin_TransactionHeaderCode so that the detail rows
                             ' below attach to the record just created.
-                            If Not prmFinTransactionHeaderCodeReturn.Value = Nothing Then
+                            If sFinHeaderCode = "" AndAlso Not prmFinTransactionHeaderCodeReturn.Value = Nothing Then
                                 prmFin_TransactionHeaderCode.Value = prmFinTransactionHeaderCodeReturn.Value
                             Else
                                 prmFin_TransactionHeaderCode.Value = sFinHeaderCode
@@ -1623,6 +1625,8 @@ Public Class clsAutomationCFTranDesc
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_SaveCFTranHeaderDetail = False
         End Try
 
     End Function
@@ -1838,7 +1842,7 @@ Public Class clsAutomationCFTranDesc
 
     ''' <summary>
     ''' Renames Sheet1 to Sheet6 to the names used by the template. The first row is deleted on
-    ''' every sheet except the import sheet. Any failure is swallowed after Excel is shut.
+    ''' every sheet except the import sheet. Any failure is passed on to the caller after Excel is shut.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, ByRef strFileName As String) As Boolean
         Dim ExcelApp As New Microsoft.Office.Interop.Excel.Application
@@ -1888,6 +1892,7 @@ Public Class clsAutomationCFTranDesc
         Catch ex As Exception
             ExcelApp.DisplayAlerts = False
             FMergeBusiness.clsExtended.gf_KillExcelProcess(ExcelApp, ExcelWorkBook)
+            Throw
         End Try
 
     End Function
