@@ -393,7 +393,7 @@ Partial Public Class clsAutomationCOA
                                                     ' For example, "CF 01" fails here even though its
                                                     ' first character is fine.
                                                     If lstrTemp.Contains(" ") Then
-                                                        ps_ImportCOAExcelValidation(tblErrorLog, "L", lCtr + 1, 9, clsError.resourcesError.GetString("CodeWithSpace"), "", "")
+                                                        ps_ImportCOAExcelValidation(tblErrorLog, "L", lCtr + 1, 9, clsError.resourcesError.GetString("CodeWithSpace"), sOrWorksheetName, "")
                                                         pf_ImportCOAExcelValidation = False
                                                     End If
                                                 End If
