@@ -100,6 +100,7 @@ Partial Public Class clsAutomationCOA
                 End Select
                 .Rows(iCount)("ErrorMsg") = sErrorString
             End With
+            ps_ImportCOAExcelValidation = True
         Catch ex As Exception
         End Try
     End Function
@@ -110,14 +111,14 @@ Partial Public Class clsAutomationCOA
     ''' </summary>
     Public Function gf_ExportErrorWorkSheet(ByRef strLocation As String, ByRef tblErrorLog As DataTable, ByRef sOriWorksheetName As String, _
                                             ByRef sErrorWsName As String, ByRef blnIsAfterOriWorksheet As Boolean) As Boolean
+        Dim CXLApp As Excel.Application = Nothing
+        Dim m_objBooks As Excel.Workbook = Nothing
         Try
             Dim i As Integer
             Dim iCount As Integer
             Dim sStrineActualDb As String
             Dim sColumnString As String
-            Dim CXLApp As Excel.Application
             Dim newWorkSheet As Excel.Worksheet
-            Dim m_objBooks As Excel.Workbook
             Dim Font As Object
             Dim nextColumn As Integer
             Dim iMisplacedValue As Integer
@@ -201,8 +202,10 @@ Partial Public Class clsAutomationCOA
             CXLApp.DisplayAlerts = True
             ' Closes the workbook and the Excel instance opened above.
             Call gf_KillExcelProcess(CXLApp, m_objBooks)
+            gf_ExportErrorWorkSheet = True
         Catch ex As Exception
             MsgBox(ex.Message)
+            Call gf_KillExcelProcess(CXLApp, m_objBooks)
         End Try
     End Function
 
