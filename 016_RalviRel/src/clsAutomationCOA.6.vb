@@ -146,7 +146,8 @@ Partial Public Class clsAutomationCOA
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedCOALevelDuplicate = False
+            ' For levels 2 to 4 a query failure counts as a duplicate, so the code is not saved.
+            gf_ValidatedCOALevelDuplicate = (iType >= 2 AndAlso iType <= 4)
         End Try
     End Function
 
@@ -204,7 +205,8 @@ Partial Public Class clsAutomationCOA
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedCOALevelDescDuplicate = False
+            ' For levels 2 to 4 a query failure counts as a duplicate, so the description is not saved.
+            gf_ValidatedCOALevelDescDuplicate = (iType >= 2 AndAlso iType <= 4)
         End Try
     End Function
 
