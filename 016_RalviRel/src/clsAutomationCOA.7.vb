@@ -20,8 +20,8 @@ Partial Public Class clsAutomationCOA
     Inherits FMergeBusiness.clsData
     ''' <summary>
     ''' Returns True when the group already has this sub category code stored under a different
-    ''' description, meaning the code is taken by another sub category. A failed query also returns
-    ''' False, so an error reads as "no duplicate" rather than stopping the import.
+    ''' description, meaning the code is taken by another sub category. A failed query returns
+    ''' True, so an error holds the row back rather than letting it be imported.
     ''' </summary>
     Public Function gf_ValidatedCFSubCatDuplicated(ByRef sCode As String, ByRef sDesc As String, _
                                                   ByRef sOtherGroupFileCode As String) As Boolean
@@ -75,14 +75,14 @@ Partial Public Class clsAutomationCOA
             End With
 
         Catch ex As Exception
-            gf_ValidatedCFSubCatDuplicated = False
+            gf_ValidatedCFSubCatDuplicated = True
         End Try
 
     End Function
 
     ''' <summary>
     ''' The reverse of gf_ValidatedCFSubCatDuplicated. Returns True when the group has this
-    ''' description under a different code. Errors return False, as there.
+    ''' description under a different code. Errors return True, as there.
     ''' </summary>
     Public Function gf_ValidatedCFSubCatDescDuplicated(ByRef sCode As String, ByRef sDesc As String, _
                                                   ByRef sOtherGroupFileCode As String) As Boolean
@@ -131,7 +131,7 @@ Partial Public Class clsAutomationCOA
             End With
 
         Catch ex As Exception
-            gf_ValidatedCFSubCatDescDuplicated = False
+            gf_ValidatedCFSubCatDescDuplicated = True
         End Try
 
     End Function
