@@ -249,7 +249,8 @@ Partial Public Class clsAutomationCOA
     ''' <summary>
     ''' Renames the template's ten default sheets to the names the import expects and drops the
     ''' first row of every sheet except the first. The workbook must contain sheets named Sheet1 to
-    ''' Sheet10. A missing sheet sends the method to the catch without saving.
+    ''' Sheet10. A missing sheet sends the method to the catch without saving, and the error is
+    ''' passed on to the caller.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, ByRef strFileName As String) As Boolean
         Dim excelApp As New Excel.Application
@@ -306,6 +307,7 @@ Partial Public Class clsAutomationCOA
             ' Alerts are switched off so that Save does not wait on a dialog.
             excelApp.DisplayAlerts = False
             excelWb.Save()
+            gf_ChangeWorksheetName = True
             ' The Excel instance created here is passed to gf_KillExcelProcess on both the success
             ' path and the error path.
             clsExtended.gf_KillExcelProcess(excelApp, excelWb)
@@ -313,6 +315,7 @@ Partial Public Class clsAutomationCOA
         Catch ex As Exception
             excelApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(excelApp, excelWb)
+            Throw
         End Try
     End Function
 
@@ -426,8 +429,8 @@ Partial Public Class clsAutomationCOA
                 strCodeName = "L4Code"
                 strDescName = "L4Desc"
 
-                strExcelCodeName = strExcelCol6
-                strExcelDescName = strExcelCol7
+                strExcelCodeName = strExcelCol7
+                strExcelDescName = strExcelCol8
             End If
 
             If intType = 5 Then
