@@ -195,9 +195,9 @@ Partial Public Class clsAutomationCOA
             gf_BuildImportDataTable(dtblLevelTwo, dtblLevelThree, dtblLevelFour, dtblSubCategory)
 
             intCount = 0
-            ' IndexOf is case-sensitive, so "Book.XLS" becomes "Book.XLS.xls". Names ending in
+            ' IndexOf ignores case, so "Book.XLS" is left as it is. Names ending in
             ' ".xlsx" contain ".xls" and are left as they are.
-            intCount = strLocation.IndexOf(".xls")
+            intCount = strLocation.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             ' Only the "no .xls anywhere in the path" case is changed.
             If intCount = -1 Then
@@ -206,6 +206,7 @@ Partial Public Class clsAutomationCOA
 
             If clsExtended.gf_ValidateExcelFileIsOpen(strLocation, strErrMsg) = False Then
                 gclsError.gf_ErrorHandler(strErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
                 gf_ImportCOA = False
                 Exit Function
             End If
