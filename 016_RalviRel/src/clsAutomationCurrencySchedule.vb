@@ -205,7 +205,7 @@ Public Class clsAutomationCurrencySchedule
             lngWorkSheetIndex = 0
 
             ' When user key in file path without .xls extension, System will add it automatic
-            lngWorkSheetIndex = sFilePath.IndexOf(".xls")
+            lngWorkSheetIndex = sFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If lngWorkSheetIndex = -1 Then
                 sFilePath = sFilePath & ".xls"
             End If
@@ -214,6 +214,7 @@ Public Class clsAutomationCurrencySchedule
             ' gives a readable message instead of an Interop exception.
             If gf_ValidateExcelFileIsOpen(sFilePath, strMsg) = False Then '...To salve testing issues when file is opened, should throw a readable error message
                 gclsError.gf_ErrorHandler(strMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gf_KillExcelProcess(oExcel, oBook)
                 Return False
             End If
             ' This makes the hidden Excel instance ignore DDE requests, so a workbook the user
@@ -837,7 +838,10 @@ Public Class clsAutomationCurrencySchedule
             ' gf_ChangeWorksheetName renames.
             pclsConvertingRuleSetupBatch.gf_ExecuteExcel(True, oRptViewer, lDSExport, sAutomationType, sDataSourceName, sReportFileName, sExportFileName, strRuleName, sBusinessUnitCode, strExportPath, "")
 
-            gf_ChangeWorksheetName(strExportPath, sExportFileName, blnIsBudget)
+            If gf_ChangeWorksheetName(strExportPath, sExportFileName, blnIsBudget) = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             If gf_AuditTrialInsert(sFormName, strExportPath, sExportFileName, "", "", "", "", "", "", "", "", sFiscalYear, sFinPeriodCode, "", "Export", False, "") = False Then
                 gf_ExportTemplate = False
@@ -988,7 +992,7 @@ Public Class clsAutomationCurrencySchedule
     ''' Sheet1 is renamed to the import worksheet name so a filled-in template can be imported
     ''' without renaming it. On Sheet2, the first row is deleted, a title row is inserted at row 1,
     ''' and then a blank row is inserted at row 2, so the listing starts on row 3. Exceptions are
-    ''' not reported and only end the Excel session.
+    ''' reported, end the Excel session and return False.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, ByRef strFileName As String, ByRef blnIsBudget As Boolean) As Boolean
         Dim oExcel As New Excel.Application
@@ -998,6 +1002,7 @@ Public Class clsAutomationCurrencySchedule
         Dim oSheet As Excel.Worksheet
 
         Try
+            gf_ChangeWorksheetName = True
             oBook = oExcel.Workbooks.Open(strExportPath & "\" & strFileName & ".xls")
 
             oSheet1 = oBook.Sheets.Item("Sheet1")
@@ -1038,6 +1043,8 @@ Public Class clsAutomationCurrencySchedule
         Catch ex As Exception
             oExcel.DisplayAlerts = False
             gf_KillExcelProcess(oExcel, oBook)
+            gclsError.gf_ErrorHandler(ex)
+            gf_ChangeWorksheetName = False
         End Try
     End Function
 
