@@ -212,10 +212,11 @@ Public Class clsAutomationDCFCat
                 sDataPath = sDataPath & ".xls"
             End If
 
-            ' This check runs before Excel opens the file. On failure only the message is
-            ' shown; the workbook has not been opened yet.
+            ' This check runs before Excel opens the file. On failure the message is shown
+            ' and the Excel instance is released; the workbook has not been opened yet.
             If gf_ValidateExcelFileIsOpen(sDataPath, sMessage) = False Then
                 gclsError.gf_ErrorHandler(sMessage, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gf_KillExcelProcess(xlsApp, xlsWB)
                 gf_ImportDCFCat = False
                 Exit Function
             End If
@@ -870,7 +871,7 @@ Public Class clsAutomationDCFCat
                                         CFSubCatCont = False
                                     End If
                                     'DESCRIPTION must not contain a space at the beginning and at the end
-                                    sCheckInvalidDesc = Trim(.Rows(iRowIndex).Item("CategoryDesc").ToString).Substring(0, 1)
+                                    sCheckInvalidDesc = .Rows(iRowIndex).Item("CategoryDesc").ToString.Substring(0, 1)
                                     If sCheckInvalidDesc = " " Then
                                         pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "B", iRowIndex + 1, sOriWsName, 2, "DCF Category Description")
                                         pf_ImportDCFCatExcelValidation = False
@@ -918,7 +919,7 @@ Public Class clsAutomationDCFCat
                                             pf_ImportDCFCatExcelValidation = False
                                         End If
                                         'DESCRIPTION must not contain a space at the beginning and at the end
-                                        sCheckInvalidTranxDesc = Trim(.Rows(iRowIndex).Item("TranxDesc").ToString).Substring(0, 1)
+                                        sCheckInvalidTranxDesc = .Rows(iRowIndex).Item("TranxDesc").ToString.Substring(0, 1)
                                         If sCheckInvalidTranxDesc = " " Then
                                             pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "D", iRowIndex + 1, sOriWsName, 2, "DCF Transaction Description")
                                             pf_ImportDCFCatExcelValidation = False
@@ -1001,7 +1002,7 @@ Public Class clsAutomationDCFCat
                                         CFSubCatCont = False
                                     End If
                                     'DESCRIPTION must not contain a space at the beginning and at the end
-                                    sCheckInvalidDesc = Trim(.Rows(iRowIndex).Item("CategoryDesc").ToString).Substring(0, 1)
+                                    sCheckInvalidDesc = .Rows(iRowIndex).Item("CategoryDesc").ToString.Substring(0, 1)
                                     If sCheckInvalidDesc = " " Then
                                         pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "B", iRowIndex + 1, sOriWsName, 2, "DCF Category Description")
                                         pf_ImportDCFCatCFSubCatExcelValidation = False
@@ -1101,7 +1102,7 @@ Public Class clsAutomationDCFCat
                                         CFSubCatCont = False
                                     End If
                                     'DESCRIPTION must not contain a space at the beginning and at the end
-                                    sCheckInvalidDesc = Trim(.Rows(iRowIndex).Item("CategoryDesc").ToString).Substring(0, 1)
+                                    sCheckInvalidDesc = .Rows(iRowIndex).Item("CategoryDesc").ToString.Substring(0, 1)
                                     If sCheckInvalidDesc = " " Then
                                         pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "B", iRowIndex + 1, sOriWsName, 2, "DCF Category Description")
                                         pf_ImportDCFCatGrpEntityExcelValidation = False
@@ -1153,7 +1154,7 @@ Public Class clsAutomationDCFCat
                                             pf_ImportDCFCatGrpEntityExcelValidation = False
                                         End If
                                         'DESCRIPTION must not contain a space at the beginning and at the end
-                                        sCheckInvalidTranxDesc = Trim(.Rows(iRowIndex).Item("TranxDesc").ToString).Substring(0, 1)
+                                        sCheckInvalidTranxDesc = .Rows(iRowIndex).Item("TranxDesc").ToString.Substring(0, 1)
                                         If sCheckInvalidTranxDesc = " " Then
                                             pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "E", iRowIndex + 1, sOriWsName, 2, "DCF Transaction Description")
                                             pf_ImportDCFCatGrpEntityExcelValidation = False
@@ -2173,6 +2174,7 @@ Public Class clsAutomationDCFCat
                         If sFinCode = "" Then
                             'If this is a new record then insert new item
                             sCommand = "Finproc_M_DCF_TranxDesc_Insert"
+                            prmFinCode = New SqlClient.SqlParameter("@Fin_DCF_TranxDesc_ReturnCode", SqlDbType.Int)
                             prmFinCode.Value = 0
                             prmFinCode.Direction = ParameterDirection.Output
                             sAction = "Insert"
@@ -2297,6 +2299,7 @@ Public Class clsAutomationDCFCat
                         If sFinCode = "" Then
                             'If this is a new record then insert new item
                             sCommand = "Finproc_M_DCF_Category_MainInsert"
+                            prmFinCode = New SqlClient.SqlParameter("@Fin_DCF_Category_ReturnCode", SqlDbType.Int)
                             prmFinCode.Direction = ParameterDirection.Output
                             prmFinCode.Value = ""
                             prmFinCode.Value = 0
@@ -3080,6 +3083,7 @@ Public Class clsAutomationDCFCat
             'Change alert setting, close and release Excel objects in memory
             xlsApp.DisplayAlerts = False
             gf_KillExcelProcess(xlsApp, xlsWB)
+            Throw
         End Try
 
     End Function
