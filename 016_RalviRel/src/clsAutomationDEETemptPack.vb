@@ -140,6 +140,7 @@ Public Class clsAutomationDEETemptPack
             If iStartPos = -1 Then strLoc = strLoc & ".xls"
             If clsExtended.gf_ValidateExcelFileIsOpen(strLoc, lErrMessage) = False Then
                 gclsError.gf_ErrorHandler(lErrMessage, System.Windows.Forms.MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
                 gf_ImportDEETemptPack = False
                 Exit Function
             End If
@@ -210,7 +211,11 @@ Public Class clsAutomationDEETemptPack
 
             System.Windows.Forms.Application.DoEvents()
             dtblErrorLog.Rows.Clear()
-            gf_ValidatedImportDEETemptPackExcel(dsRefEntityExcel, dtblErrorLog, strDEETemptPackWSName, dtblDEETempPackMain, dtblDEETempPackDetail, dtblDEETemptPackType, dtblDEETemptPackTypeDataSource)
+            If gf_ValidatedImportDEETemptPackExcel(dsRefEntityExcel, dtblErrorLog, strDEETemptPackWSName, dtblDEETempPackMain, dtblDEETempPackDetail, dtblDEETemptPackType, dtblDEETemptPackTypeDataSource) = False AndAlso dtblErrorLog.Rows.Count = 0 Then
+                ProgressBar.Value = 0
+                gf_ImportDEETemptPack = False
+                Exit Function
+            End If
             ProgressBar.Increment(30)
             System.Windows.Forms.Application.DoEvents()
 
