@@ -233,7 +233,7 @@ Partial Public Class clsAutomationDEETemptSetup
             End With
 
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 
@@ -268,7 +268,7 @@ Partial Public Class clsAutomationDEETemptSetup
             End With
 
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 
@@ -303,7 +303,7 @@ Partial Public Class clsAutomationDEETemptSetup
             End With
 
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 
