@@ -55,8 +55,11 @@ Partial Public Class clsAutomationDEETemptSetup
                 End If
             End With
 
-        Catch ex As Exception
+            gf_RetrieveRecord = True
 
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_RetrieveRecord = False
         End Try
 
     End Function
