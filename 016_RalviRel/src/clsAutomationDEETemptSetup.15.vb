@@ -187,12 +187,14 @@ Partial Public Class clsAutomationDEETemptSetup
             objExcelApp.DisplayAlerts = False
             objWorkBook.Save()
             gf_KillExcelProcess(objExcelApp, objWorkBook)
+            gf_ChangeWorksheetName = True
 
         Catch ex As Exception
             ' On error the workbook is closed without saving, so no partial renames are written to
             ' disk.
             objExcelApp.DisplayAlerts = False
             gf_KillExcelProcess(objExcelApp, objWorkBook)
+            Throw
         End Try
     End Function
 
@@ -325,7 +327,7 @@ Partial Public Class clsAutomationDEETemptSetup
                 With dsSetup.Tables(0)
                     If .Rows.Count > 0 Then
                         ' If an error occurs midway, the rows added so far stay in the table,
-                        ' because the catch swallows the exception.
+                        ' and the error is reported.
                         For i As Integer = 0 To .Rows.Count - 1
                             dtblSourceRow = dtblSourceFormat.NewRow
 
@@ -343,7 +345,10 @@ Partial Public Class clsAutomationDEETemptSetup
                     End If
                 End With
             End If
+            gf_RetrieveSourceFormat = True
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_RetrieveSourceFormat = False
         End Try
     End Function
 
