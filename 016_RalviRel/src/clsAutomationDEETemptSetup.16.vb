@@ -126,6 +126,8 @@ Partial Public Class clsAutomationDEETemptSetup
 
             End With
 
+            gf_IntializeSegmentListing = True
+
         Catch ex As Exception
             ' Rows copied before an error stay in the target table.
             gclsError.gf_ErrorHandler(ex, True)
