@@ -131,6 +131,7 @@ Partial Public Class clsAutomationDEETemptSetup
             ' opened.
             If gf_ValidateExcelFileIsOpen(strDefaultLoc, strErr) = False Then
                 gclsError.gf_ErrorHandler(strErr, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gf_KillExcelProcess(oExcelApp, oExcelBook)
                 gf_ImportEEETemptSetup = False
                 Exit Function
             End If
@@ -213,7 +214,7 @@ Partial Public Class clsAutomationDEETemptSetup
             ' Get last row with value
             intExcelLastRow_DEETemptSetup = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strDEETemptSetupWSName)
             intExcelLastRow_DEEBudget = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strDEnEBudgetSetupWSName)
-            intExcelLastRow_DEESegment = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strBizSegmentWSName)
+            intExcelLastRow_DEESegment = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strDEnESegmentSetupWSName)
             intExcelLastRow_DEENTFS = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strDEnENTFSSetupWSName)
             intExcelLastRow_DEECF = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strDEnECFSetupWSName)
             intExcelLastRow_DEEInterCo = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strDEnEInterCoSetupWSName)
