@@ -174,7 +174,7 @@ Partial Public Class clsAutomationDEETemptSetup
                                         ' Formats outside the list may not carry a method, so any
                                         ' value here is an error.
                                         If Trim(IsDBStrNull(.Rows(lRowCount)("CFMethod"))).Length <> 0 Then
-                                            pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "CFMethod", lRowCount + 1, sOriWsName, 30, "")
+                                            pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "C", lRowCount + 1, sOriWsName, 30, "")
                                             gf_ValidatedImportDEECFExcel = False
                                             bValidatedResult = False
                                         End If
