@@ -10,12 +10,15 @@ Partial Public Class clsAutomationEntReference
     ''' <summary>
     ''' Appends a sheet named sErrorWsName to the workbook at strLocation and writes one row per
     ''' tblErrorLog entry (index, link to the faulty cell, message). It then places the sheet before
-    ''' sSelectedWSName and saves back to the same file. Any exception is caught by the empty Catch.
+    ''' sSelectedWSName and saves back to the same file. Any exception is caught, logged and returns False.
     ''' </summary>
     Public Function gf_ExportErrorWorkSheet(ByRef strLocation As String, _
                                                 ByRef tblErrorLog As DataTable, _
                                                 ByRef sErrorWsName As String, _
                                                 ByRef sSelectedWSName As String) As Boolean
+
+        Dim objErrorApp As Excel.Application = Nothing
+        Dim objErrorBook As Excel.Workbook = Nothing
 
         Try
 
@@ -24,9 +27,8 @@ Partial Public Class clsAutomationEntReference
             Dim sFormula As String
             Dim sLinkName As String
 
-            Dim objErrorApp As Excel.Application = New Excel.ApplicationClass
+            objErrorApp = New Excel.ApplicationClass
             Dim objErrorSheet As Excel.Worksheet
-            Dim objErrorBook As Excel.Workbook
             Dim iColWidth As Integer
 
 
@@ -131,8 +133,11 @@ Partial Public Class clsAutomationEntReference
 
             ' Must come after the save. If an earlier step throws, this line is not reached.
             gf_KillExcelProcess(objErrorApp, objErrorBook)
+            gf_ExportErrorWorkSheet = True
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_KillExcelProcess(objErrorApp, objErrorBook)
         End Try
 
     End Function
