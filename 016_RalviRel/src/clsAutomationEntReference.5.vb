@@ -176,6 +176,7 @@ Partial Public Class clsAutomationEntReference
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             gf_ValidatedRefEntity = False
         End Try
     End Function
@@ -216,6 +217,7 @@ Partial Public Class clsAutomationEntReference
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             gf_ValidatedEntity = False
         End Try
     End Function
@@ -334,6 +336,7 @@ Partial Public Class clsAutomationEntReference
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             gf_ValidatedCountry = False
         End Try
     End Function
