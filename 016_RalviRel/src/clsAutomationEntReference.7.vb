@@ -33,7 +33,11 @@ Partial Public Class clsAutomationEntReference
             Dim sGroupCode As String = "ABC"
 
             gf_ClearDatatable()
-            gf_InitializeExcel(chkWithRecord.Checked)
+            If Not gf_InitializeExcel(chkWithRecord.Checked) Then
+                gclsError.gf_ErrorHandler("Export failed.", MessageBoxButtons.OK, MessageBoxIcon.Warning, True)
+                gf_KillExcelProcess(ExcelTemplateApp, ExcelTemplateBook)
+                Return False
+            End If
             Dim lFileName As String = txtFileName.Text.Trim
 
             If lFileName = "" Then

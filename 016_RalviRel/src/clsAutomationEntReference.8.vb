@@ -265,11 +265,10 @@ Partial Public Class clsAutomationEntReference
                 End If
             End With
 
-            ' "CL" fills the customer location list and "CA" the customer asset list. Their return
-            ' values are not checked, so this function can still return True after a country list
-            ' has failed.
-            gf_InitializeCountryList("CL", dtExportCLList)
-            gf_InitializeCountryList("CA", dtExportCAList)
+            ' "CL" fills the customer location list and "CA" the customer asset list. If either
+            ' country list fails, this function returns False.
+            If Not gf_InitializeCountryList("CL", dtExportCLList) Then Return False
+            If Not gf_InitializeCountryList("CA", dtExportCAList) Then Return False
 
         Catch ex As Exception
             Return False
