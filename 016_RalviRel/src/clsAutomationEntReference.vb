@@ -161,9 +161,9 @@ Partial Public Class clsAutomationEntReference
             blnBizSegWhse = False
             blnCLWhse = False
             blnCAWhse = False
-            ' The match is case-sensitive and also matches ".xlsx". For example, "ref" becomes
-            ' "ref.xls", "book.xlsx" stays as it is, and "Ref.XLS" becomes "Ref.XLS.xls".
-            iIndexOfXLS = stFilePath.IndexOf(".xls")
+            ' The match ignores case and also matches ".xlsx". For example, "ref" becomes
+            ' "ref.xls", "book.xlsx" stays as it is, and "Ref.XLS" stays as it is.
+            iIndexOfXLS = stFilePath.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             'Default location directory format
             If iIndexOfXLS = -1 Then
                 stFilePath = (stFilePath & ".xls")
@@ -171,6 +171,7 @@ Partial Public Class clsAutomationEntReference
 
             If Not clsExtended.gf_ValidateExcelFileIsOpen(stFilePath, strExcelBusyErr) Then
                 gclsError.gf_ErrorHandler(strExcelBusyErr, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(objExcel, objWorkBook)
                 gf_ImportRefEntityTrans = False
                 Exit Function
             End If
