@@ -98,6 +98,7 @@ Public Class clsAutomationNTFSJr
 
             If clsExtended.gf_ValidateExcelFileIsOpen(sPath, strError) = False Then
                 gclsError.gf_ErrorHandler(strError, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(objApp, objWb)
                 Return False
             End If
 
@@ -218,6 +219,7 @@ lblExist:
                 'Purpose: log the data inserted
                 If clsExtended.gf_AuditTrialInsert(sFormName, sPath, "", "", "", "", "", "", "", "", "", "", "", "", "Import", True, "") = False Then
                     gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                    FMergeBusiness.clsConnection.gf_RollbackTrans()
                     ProgressBar.Value = 0
                     gf_ImportNTFSJEAllocation = False
                     Exit Function
@@ -922,7 +924,7 @@ lblExist:
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSJEAllocation = False
+            Throw
         End Try
 
     End Function
@@ -969,7 +971,7 @@ lblExist:
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSJEAllocationDuplicated = False
+            Throw
         End Try
 
     End Function
@@ -1016,7 +1018,7 @@ lblExist:
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSJEAllocationDescDuplicated = False
+            Throw
         End Try
 
     End Function
