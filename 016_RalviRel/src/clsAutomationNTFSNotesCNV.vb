@@ -148,8 +148,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
         ' (headers), phase II (cell checks), phase III (database and cross-row checks), the
         ' reimport guard and the saves. A failing phase writes its errors to the ErrorList
         ' worksheet and stops before anything is saved. The Excel instance is created here,
-        ' outside the Try, and is released through gf_KillExcelProcess on the paths that open
-        ' the workbook.
+        ' outside the Try, and is released through gf_KillExcelProcess.
         Dim excelApp As New Excel.Application
         Dim excelCon As Excel.Workbook
         Dim excelWs As Excel.Worksheet
@@ -201,13 +200,14 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             intCount = 0
             ' A path that contains ".xls" anywhere, ".xlsx" included, is used as typed;
             ' otherwise ".xls" is appended. Example: C:\Data\setup becomes C:\Data\setup.xls.
-            ' The match is case-sensitive.
-            intCount = sExcelConFilePath.IndexOf(".xls")
+            ' The match ignores case.
+            intCount = sExcelConFilePath.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intCount = -1 Then sExcelConFilePath = sExcelConFilePath & ".xls"
 
             ' Check that the file to be open is not already being used.
             If clsExtended.gf_ValidateExcelFileIsOpen(sExcelConFilePath, sReturnString) = False Then
                 gclsError.gf_ErrorHandler(sReturnString, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(excelApp, excelCon)
                 gf_ImportNTFSNotesCNV = False
                 Exit Function
             End If
@@ -390,6 +390,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                     gclsError.gf_ErrorHandler("Import failed.", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error, True)
                     ProgressBar.Value = 0
                     gf_ImportNTFSNotesCNV = False
+                    Exit Function
                 End If
 
 
@@ -725,7 +726,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                         'STANDARD CODE LIMIT TO 100 CHARACTERS
                                         If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Description")).Length > 100 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 2, "Template Conversion Description", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 2, "hundred (100)", sOriWorksheetName, "")
                                             pf_ImportNTFSNotesCNVExcelValidation = False
                                             blnValidated = False
 
@@ -1601,7 +1602,10 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             gf_ClearDatatable()
 
             'Initialize dataset for export BEFORE assigning dataset to report viewer
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             sReturnString = ""
 
@@ -1616,7 +1620,10 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
             ' This runs after the file is written. It sets the sheet name the import looks
             ' for, so a file exported here can be imported back.
-            gf_ChangeWorksheetName(strNTFSExportPath, sFileName)
+            If gf_ChangeWorksheetName(strNTFSExportPath, sFileName) = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             If clsExtended.gf_AuditTrialInsert(sFormName, strNTFSExportPath, sFileName, "", "", "", "", "", "", "", "", "", "", "", "Export", False, String.Empty) = False Then
                 gf_ExportTemplate = False
@@ -1817,6 +1824,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
         Dim xlSheet3 As Excel.Worksheet
 
         Try
+            gf_ChangeWorksheetName = True
             xlBook = xlApp.Workbooks.Open(strExportPath & "\" & strFileName & ".xls")
 
             xlSheet1 = xlBook.Sheets("Sheet1")
@@ -1871,10 +1879,12 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             clsExtended.gf_KillExcelProcess(xlApp, xlBook)
 
         Catch ex As Exception
-            ' Excel is released on failure too. No message is shown from here, and the export
-            ' goes on to its audit step.
+            ' Excel is released on failure too. The error is shown and False is returned, so
+            ' the export stops before its audit step.
+            gf_ChangeWorksheetName = False
             xlApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(xlApp, xlBook)
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
 
