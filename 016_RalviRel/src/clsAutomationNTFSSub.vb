@@ -144,6 +144,7 @@ Public Class clsAutomationNTFSSub
             If clsExtended.gf_ValidateExcelFileIsOpen(sImportPath, strErrorMsg) = False Then
                 gclsError.gf_ErrorHandler(strErrorMsg, MessageBoxButtons.OK, _
                                                       MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(pExcelApp, pExcelWorkbook)
                 gf_ImportNTFSCategory = False
                 Exit Try
             End If
@@ -1996,9 +1997,10 @@ Public Class clsAutomationNTFSSub
             clsExtended.gf_KillExcelProcess(pExcelApp, pExcelWorkbook)
 
         Catch ex As Exception
-            ' Any failure while reshaping the template closes Excel without a message.
+            ' Any failure while reshaping the template closes Excel and is passed on to the caller.
             pExcelApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(pExcelApp, pExcelWorkbook)
+            Throw
 
         End Try
     End Function
