@@ -130,6 +130,7 @@ Public Class clsAutomationNTFSSubCNV
 
             If clsExtended.gf_ValidateExcelFileIsOpen(strOriPath, lExcelWorksheetName) = False Then
                 gclsError.gf_ErrorHandler(lExcelWorksheetName, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                Call clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
                 blnValidate = False
                 Exit Try
             End If
@@ -229,6 +230,7 @@ Public Class clsAutomationNTFSSubCNV
                     gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                     ProgressBar.Value = 0
                     blnValidate = False
+                    Exit Try
                 End If
 
                 If pclsAutomationNTFSNotesCNVCommon.gf_SaveConversionRecord(dtblNTFSConversionRule, dtblNTFSSubCatConversion, Nothing) = False Then
@@ -491,7 +493,7 @@ Public Class clsAutomationNTFSSubCNV
                                     'F) Sub Category Conversion Description
                                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(xRowCountloop)("Description")) <> "" Then
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(xRowCountloop)("Description")).Length > 100 Then
-                                            Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", (xRowCountloop + 1).ToString, "2", "Sub Category Conversion Description", sOriWorksheetName)
+                                            Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", (xRowCountloop + 1).ToString, "2", "hundred (100)", sOriWorksheetName)
                                             blnValidate = False
                                             blnValidateData = False
                                         End If
@@ -932,7 +934,7 @@ Public Class clsAutomationNTFSSubCNV
             End With
 
         Catch ex As Exception
-            blnValidate = False
+            Throw
         End Try
 
         Return blnValidate
@@ -991,7 +993,7 @@ Public Class clsAutomationNTFSSubCNV
             End With
 
         Catch ex As Exception
-            blnValidate = False
+            Throw
         End Try
 
         Return blnValidate
@@ -1050,7 +1052,7 @@ Public Class clsAutomationNTFSSubCNV
             End With
 
         Catch ex As Exception
-            blnValidate = False
+            Throw
         End Try
 
         Return blnValidate
@@ -1098,7 +1100,7 @@ Public Class clsAutomationNTFSSubCNV
             End With
 
         Catch ex As Exception
-            blnValidate = False
+            Throw
         End Try
 
         Return blnValidate
