@@ -161,6 +161,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
             ' strActiveFileList holds the message shown.
             If clsExtended.gf_ValidateExcelFileIsOpen(strFileName, strActiveFileList) = False Then
                 gclsError.gf_ErrorHandler(strActiveFileList, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(iExcel, uWorkbook)
                 gf_ImportNTFSSubGroupExportExcl = False
                 Exit Function
             End If
@@ -294,6 +295,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                     gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                     ProgressBar.Value = 0
                     gf_ImportNTFSSubGroupExportExcl = False
+                    Exit Function
                 End If
 
                 ' gf_SaveRecord below reads Fin_Notes_Conversion_Code from each main row. Any
@@ -1547,6 +1549,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                 ' then inserted again from the sheet.
                 If gf_DeleteRecord(sFin_Notes_Export_Excl_Code, False) = False Then
                     clsConnection.gf_RollbackTrans()
+                    gf_SaveRecord = False
                     Exit Function
                 End If
                 sAction = "Update"
@@ -2008,7 +2011,8 @@ Public Class clsAutomationNTFSSubGroupExportExcl
     End Function
     ''' <summary>
     ''' Opens the exported file in a separate Excel instance. It renames the three sheets, puts a
-    ''' title above each listing and saves. Errors only release the workbook.
+    ''' title above each listing and saves. Errors release the workbook and are passed on to the
+    ''' caller.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, ByRef strFileName As String) As Boolean
         Dim iExcel As New Excel.Application()
@@ -2068,6 +2072,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
         Catch ex As Exception
             iExcel.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(iExcel, uWorkbook)
+            Throw
         End Try
     End Function
 
