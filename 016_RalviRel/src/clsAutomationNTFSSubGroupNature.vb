@@ -149,6 +149,7 @@ Public Class clsAutomationNTFSSubGroupNature
             If gf_ValidateExcelFileIsOpen(lCellValue, sMsg) = False Then
                 gclsError.gf_ErrorHandler(sMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 blnIsImportOk = False
+                gf_KillExcelProcess(pExcelApp, pExcelWorkBook)
                 Return False
             Else
                 ' Keeps other applications' DDE requests from being served by this Excel instance
@@ -278,6 +279,7 @@ Public Class clsAutomationNTFSSubGroupNature
                             gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                             ProgressBar.Value = 0
                             blnIsImportOk = False
+                            Return False
                         End If
                         '-- Start Import Conversion Code
 
@@ -1480,6 +1482,7 @@ Public Class clsAutomationNTFSSubGroupNature
                 ' before the update. If that fails, the transaction is rolled back.
                 If gf_DeleteRecord(sFin_Notes_Export_Nature_Code, False) = False Then
                     clsConnection.gf_RollbackTrans()
+                    gf_SaveRecord = False
                     Exit Function
                 End If
 
