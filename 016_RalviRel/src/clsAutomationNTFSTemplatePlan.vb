@@ -107,6 +107,7 @@ Public Class clsAutomationNTFSTemplatePlan
             'Check whether excel file is open
             If Not clsExtended.gf_ValidateExcelFileIsOpen(sPathAndFile, sErrorMsg) Then
                 gclsError.gf_ErrorHandler(sErrorMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(LExcel, LWb)
                 Return False
                 Exit Function
             End If
@@ -235,6 +236,7 @@ Public Class clsAutomationNTFSTemplatePlan
                 If Not clsExtended.gf_AuditTrialInsert(sFormName, sPathAndFile, "", "", "", "", "", "", "", "", "", "", "", "", _
                 "Import", True, "") Then
                     gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                    clsConnection.gf_RollbackTrans()
                     ProgressBar.Value = 0
                     Return False
                     Exit Function
