@@ -100,6 +100,7 @@ Public Class clsAutomationNTFSTranx
                 gclsError.gf_ErrorHandler(strMessage, _
                                             MessageBoxButtons.OK, _
                                             MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(objExcel, objWB)
                 gf_ImportNTFSTranx = False
                 Exit Function
             End If
