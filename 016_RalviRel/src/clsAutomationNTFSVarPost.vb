@@ -123,6 +123,7 @@ Public Class clsAutomationNTFSVarPost
             If FMergeBusiness.clsExtended.gf_ValidateExcelFileIsOpen(sFilePath, sErrLine) = False Then
                 GlobalModule.gclsError.gf_ErrorHandler(sErrLine, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
 
+                FMergeBusiness.clsExtended.gf_KillExcelProcess(xlApp, xlWkb)
                 bResult = False
                 Exit Function
             End If
@@ -1286,7 +1287,7 @@ Public Class clsAutomationNTFSVarPost
                                 Exit Function
                             End If
 
-                            strSPName = "Finproc_M_NotesV2_Journal_Setup_MainUpdate"
+                            strSPName = "Finproc_M_NotesV2_VariancePost_MainUpdate"
 
                             sFinNotesMVarianceCodeRet = New SqlClient.SqlParameter("@Fin_Notes_MVarianceCode", SqlDbType.Int)
                             sFinNotesMVarianceCodeRet.Value = sChk
