@@ -169,6 +169,7 @@ Public Class clsAutomationOCITranx
 
             If clsExtended.gf_ValidateExcelFileIsOpen(strFilePath, strDefaultFileName) = False Then
                 gclsError.gf_ErrorHandler(strDefaultFileName, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(xlApp, xlWb)
                 gf_ImportOCITranx = False
                 Exit Function
             End If
@@ -311,6 +312,7 @@ Public Class clsAutomationOCITranx
             'NOTE: For other import processing, this block should be only execute once if the action is not importing line by line StrExcelFileName
             If clsExtended.gf_AuditTrialInsert(sFormName, strFilePath, "", "", "", "", "", "", "", "", "", "", "", "", "Import", True) = False Then
                 gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsConnection.gf_RollbackTrans()
                 ProgressBar.Value = 0
                 gf_ImportOCITranx = False
                 Exit Function
@@ -1443,7 +1445,10 @@ Public Class clsAutomationOCITranx
                                         ' code only.
                                         sqlParmFin_OtherSubCategoryCode.Value = dr(j).Item("Fin_OtherSubCategoryCode")
                                         sqlParmFin_COAHeadCode.Value = dr(j).Item("Fin_COA_Code")
-                                        clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sqlSaveActualProcess, sqlParmFin_OtherSubCategoryCode, sqlParmFin_COAHeadCode)
+                                        If clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sqlSaveActualProcess, sqlParmFin_OtherSubCategoryCode, sqlParmFin_COAHeadCode) = 0 Then
+                                            gf_SaveOCISubTranx = False
+                                            Exit Function
+                                        End If
                                     End If
                                 Next
                             End If
