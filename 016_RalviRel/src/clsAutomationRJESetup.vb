@@ -188,6 +188,7 @@ Public Class clsAutomationRJESetup
             ' The import stops with the message in sErrorMsg before Interop touches the file.
             If clsExtended.gf_ValidateExcelFileIsOpen(strExcelPath, sErrorMsg) = False Then
                 gclsError.gf_ErrorHandler(sErrorMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(objExcel, objWB)
                 gf_ImportRJESetup = False
                 Exit Function
             End If
@@ -1741,6 +1742,7 @@ Public Class clsAutomationRJESetup
                     For iCount = 0 To .Rows.Count - 1
 
                         sOldCode = clsExtended.IsDBStrNull(.Rows(iCount)("Fin_RJE_Setup_Code"))
+                        sOldCodeText = ""
 
                         ' An empty key means the row matched no existing setup by code and
                         ' description during validation, so it is inserted; otherwise the
@@ -1972,7 +1974,10 @@ Public Class clsAutomationRJESetup
                         spSpecifyBal.Value = 0
                     End If
 
-                    clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sSPName, spFin_RJE_Setup_Code, spFin_COA_Code, spDrContraCode, spCrContraCode, spSpecifyBal)
+                    If clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sSPName, spFin_RJE_Setup_Code, spFin_COA_Code, spDrContraCode, spCrContraCode, spSpecifyBal) = 0 Then
+                        pf_SaveRJESetupDetail = False
+                        Exit Function
+                    End If
                 Next
             End If
         Catch ex As Exception
