@@ -152,6 +152,7 @@ Public Class clsAutomationRJESetupGroup
             ' with the user's session.
             If clsExtended.gf_ValidateExcelFileIsOpen(strFilePath, sValue) = False Then
                 gclsError.gf_ErrorHandler(sValue, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(lExcelApp, lWorkbook)
                 Return False
             End If
 
@@ -556,7 +557,7 @@ Public Class clsAutomationRJESetupGroup
                                     pf_ImportRJEFirstTwoColExcelValidation = False
                                 End If
 
-                                strToCheckChar = Trim(.Rows(iRowIndex)("RJEGroupDesc").ToString()).Substring(0, 1)
+                                strToCheckChar = .Rows(iRowIndex)("RJEGroupDesc").ToString().Substring(0, 1)
                                 If strToCheckChar = " " Then
                                     pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "B", (CInt(iRowIndex) + 1).ToString, sOriWsName, 2, "RJE Setup Grouping Description")
                                     pf_ImportRJEFirstTwoColExcelValidation = False
@@ -1718,7 +1719,7 @@ Public Class clsAutomationRJESetupGroup
         Catch ex As Exception
             lExcelApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(lExcelApp, lWorkbook)
-            Exit Function
+            Throw
         End Try
     End Function
 
