@@ -117,6 +117,7 @@ Public Class clsAutomationSOCIETranx
             ' the message shown.
             If gf_ValidateExcelFileIsOpen(txtDefaultLocDummy, sErrFormat) = False Then
                 gclsError.gf_ErrorHandler(sErrFormat, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gf_KillExcelProcess(xlApp, xlWB)
                 gf_ImportSOCIETranx = False
                 Exit Function
             End If
@@ -793,25 +794,29 @@ Public Class clsAutomationSOCIETranx
 
                                     If sFin_SOCIE_Tranx_Sub_Code = "" Then
                                         drblTranxSubAfterInsert = dtblSOCIETranxSub.NewRow
-                                        drblTranxSubAfterInsert.Item("Code") = sCode
-                                        drblTranxSubAfterInsert.Item("Description") = sDesc
+                                        drblTranxSubAfterInsert.Item("Code") = Trim(.Rows(iColCount).Item("Code"))
+                                        drblTranxSubAfterInsert.Item("Description") = Trim(.Rows(iColCount).Item("Description"))
                                         drblTranxSubAfterInsert.Item("Fin_SOCIE_Tranx_Main_Code") = sSOCIE_Tranx_Main_Code
-                                        drblTranxSubAfterInsert.Item("TranxMainCode") = sTranxMainCode
+                                        drblTranxSubAfterInsert.Item("TranxMainCode") = Trim(.Rows(iColCount).Item("TranxMainCode"))
                                         drblTranxSubAfterInsert.Item("RptBlankRow") = sTranxRptBlankRowVal
                                         dtblSOCIETranxSub.Rows.Add(drblTranxSubAfterInsert)
                                     End If
 
                                     If sSOCIE_Tranx_Main_Code = "" Then
-                                        ' A new main is queued only once per code, description
-                                        ' and type, so several sub rows under the same new
-                                        ' main produce a single insert.
-                                        drDtblTranxMain = dtblSOCIETranxMain.Select("Code = '" & sTranxMainCode & "' AND Description = '" & sTranxMain & "' AND Fin_SOCIE_TranxType_Code = '" & sFin_SOCIE_TranxType_Code & "'")
+                                        ' A new main is queued only once per code and
+                                        ' description, so several sub rows under the same new
+                                        ' main produce a single insert. A different type for
+                                        ' a main already queued is reported in column E.
+                                        drDtblTranxMain = dtblSOCIETranxMain.Select("Code = '" & sTranxMainCode & "' AND Description = '" & sTranxMain & "'")
                                         If drDtblTranxMain.Length = 0 Then
                                             drblTranxMainAfterInsert = dtblSOCIETranxMain.NewRow
-                                            drblTranxMainAfterInsert.Item("Code") = sTranxMainCode
-                                            drblTranxMainAfterInsert.Item("Description") = sTranxMain
+                                            drblTranxMainAfterInsert.Item("Code") = Trim(.Rows(iColCount).Item("TranxMainCode"))
+                                            drblTranxMainAfterInsert.Item("Description") = Trim(.Rows(iColCount).Item("TranxMain"))
                                             drblTranxMainAfterInsert.Item("Fin_SOCIE_TranxType_Code") = sFin_SOCIE_TranxType_Code
                                             dtblSOCIETranxMain.Rows.Add(drblTranxMainAfterInsert)
+                                        ElseIf IsDBStrNull(drDtblTranxMain(0).Item("Fin_SOCIE_TranxType_Code")) <> sFin_SOCIE_TranxType_Code Then
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", iColCount + 1, 9, "The same SOCIE transaction main is defined with a different SOCIE transaction type")
+                                            gf_ValidatedImportSOCIETranxExcel = False
                                         End If
                                     End If
                                 End If
