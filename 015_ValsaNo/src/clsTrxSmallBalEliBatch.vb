@@ -1137,8 +1137,8 @@ Terminate:
     ''' <summary>
     ''' Reverses the previous journal for the current group or entity and period, then runs the
     ''' removal through the journal entry form in ObreRix. sFinJournalCode returns the journal
-    ''' code found, and it stays empty when there is none. Exceptions are swallowed, so the caller
-    ''' sees the outputs as they were last set.
+    ''' code found, and it stays empty when there is none. Exceptions before a journal code is found
+    ''' are swallowed, so the caller sees the outputs as they were last set; later ones are passed on.
     ''' </summary>
     Private Function gf_RemovePrevJournal(ByRef cboGroup As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef chkIsGroup As System.Windows.Forms.CheckBox, _
                                             ByRef txtAggregateCode As DrateTix.FMerge_TextBox, ByRef cboPeriod As DrateTix.FMerge_LookUp, _
@@ -1179,7 +1179,7 @@ Terminate:
             frmToLoad = Nothing
 
             ' The type is looked up ignoring case and throws when it is not found, which ends in
-            ' the empty Catch.
+            ' the Catch.
             tyAssembType = objAssemb.GetType(strAssemblyName & "." & strClassName, True, True)
 
             If Not tyAssembType Is Nothing Then
@@ -1195,7 +1195,7 @@ Terminate:
                 strBatchErrorStatus = CallByName(frmToLoad, "gf_LoadWizardRemoveRecordBatch", CallType.Method)
             End If
         Catch ex As Exception
-
+            If sFinJournalCode <> "" Then Throw
         End Try
     End Function
 
