@@ -473,6 +473,7 @@ Public Class clsTrx_BatchImportTB
             dgvDetail.Rows(intRow).Cells("Progress").Value = 100
             dgvDetail.Rows(intRow).Cells("Status").Style.BackColor = Color.LimeGreen
             FMergeBusiness.clsConnection.gf_CommitTrans()
+            Return True
         Catch ex As Exception
             If blnInTrans Then FMergeBusiness.clsConnection.gf_RollbackTrans()
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
@@ -1011,6 +1012,7 @@ Public Class clsTrx_BatchImportTB
             Return True
 
         Catch ex As Exception
+            Call gf_ErrorMessageHandling(dgvDetails, iRow, "ImportTBError", ex.Message)
             Return False
         End Try
     End Function
@@ -1535,6 +1537,7 @@ Public Class clsTrx_BatchImportTB
             dgvDetail.Rows(intRow).Cells("Progress").Value = 100
             dgvDetail.Rows(intRow).Cells("Status").Style.BackColor = Color.LimeGreen
             FMergeBusiness.clsConnection.gf_CommitTrans()
+            Return True
 
         Catch ex As Exception
             If blnInTrans Then FMergeBusiness.clsConnection.gf_RollbackTrans()
@@ -1721,6 +1724,7 @@ Public Class clsTrx_BatchImportTB
                 ChkAll.Checked = False
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
