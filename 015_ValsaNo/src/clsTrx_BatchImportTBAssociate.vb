@@ -155,7 +155,7 @@ Public Class clsTrx_BatchImportTBAssociate
             dgvDetail.Rows(intRow).Cells("Status").Value = "Completed"
             dgvDetail.Rows(intRow).Cells("Progress").Value = 100
             dgvDetail.Rows(intRow).Cells("Status").Style.BackColor = Color.LimeGreen
-
+            Return True
 
         Catch ex As Exception
             ' Any exception puts its message in Status, and the row returns False.
@@ -564,7 +564,7 @@ Public Class clsTrx_BatchImportTBAssociate
                 End With
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 
