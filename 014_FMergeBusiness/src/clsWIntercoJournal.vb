@@ -691,7 +691,7 @@ Public Class clsWIntercoJournal
                 sBookFinEntityID.Value = 0
                 blnbookIsReference.Value = False
             End If
-            If sDealEntity <> "0" Then
+            If sDealEntity <> "0" AndAlso Trim(sDealEntity) <> "" Then
                 sDbParameters2 = Split(Trim(sDealEntity), "|")
                 If sDbParameters2.Length > 0 Then
                     sDealFinEntityID.Value = sDbParameters2(0)
