@@ -48,6 +48,7 @@ Public Class clsTrx_BatchImportTBBudget
     ''' </summary>
     Public Overloads Function gf_SaveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboPeriod As FMerge_LookUp, ByRef cboPlan As FMerge_LookUp, ByRef strDirectory As String, _
                                   ByRef intRow As Integer, ByRef chkMultiplePeriod As CheckBox, ByRef rbtnYTD As RadioButton, ByRef sFormName As String) As Boolean
+        Dim blnInTrans As Boolean = False
         Try
             Dim ctlEntity As New FMerge_LookUp
             Dim ctlImportFile As New FMerge_TextBox
@@ -107,6 +108,7 @@ Public Class clsTrx_BatchImportTBBudget
             End If
 
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
 
             If chkMultiplePeriod.Checked = True Then
                 dsTempData = New DataSet
@@ -446,8 +448,10 @@ Public Class clsTrx_BatchImportTBBudget
             ' The drop runs after the commit on both branches. On the single-period branch the
             ' table name is "".
             pclsWBudgetProcessTB.gf_DropTable()
+            Return True
 
         Catch ex As Exception
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
             ' Any exception leaves its message in the row's Status cell and the row reports
             ' failure.
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
