@@ -43,6 +43,8 @@ Partial Public Class clsUFormatImportXML
             If bALL Then
                 If gf_InitializeDefaultValueTable(lDataset, dtblDefaultValue, sTableName) Then
                     blnCompressXML = True
+                Else
+                    blnResult = False
                 End If
 
             Else
@@ -51,6 +53,8 @@ Partial Public Class clsUFormatImportXML
 
                 If gf_InitializeDefaultValueTable(lDataset, drReformat, sTableName) Then
                     blnCompressXML = True
+                Else
+                    blnResult = False
                 End If
             End If
 
@@ -209,6 +213,7 @@ Partial Public Class clsUFormatImportXML
 
         Catch ex As Exception
             Decrypt = False
+            gclsError.gf_ErrorHandler(ex, False)
         End Try
 
     End Function
@@ -228,7 +233,7 @@ Partial Public Class clsUFormatImportXML
             'Path
             xmlEDoc.Load(sLocation)
         Catch exc As Exception
-            System.Console.WriteLine(exc.Message)
+            Throw
         End Try
 
         'check the password
@@ -330,7 +335,7 @@ Partial Public Class clsUFormatImportXML
             For intCounter = 0 To dtblresult.Rows.Count - 1
                 Dim dtblExistingDataTable As New DataTable
                 dtblExistingDataTable = lDataset.Tables(sExistingTableName)
-                drResult = dtblExistingDataTable.Select(sExistingFilterField & "=" & "'" & dtblresult.Rows(intCounter).Item(sExistingFilterField) & "'")
+                drResult = dtblExistingDataTable.Select(sExistingFilterField & "=" & "'" & dtblresult.Rows(intCounter).Item(sExistingFilterField).ToString().Replace("'", "''") & "'")
                 If drResult.Length > 0 Then
                     dtblresult.Rows(intCounter).Item(sNewField) = drResult(0).Item(sExistingGetField)
                 Else
@@ -362,9 +367,9 @@ Partial Public Class clsUFormatImportXML
 
     Private Function gf_DefaultValue(ByRef lDataSet As DataSet) As Boolean
         Try
-            Dim fReader As New System.IO.FileStream(Application.StartupPath & "/ObreRixDefaultValue.xml", IO.FileMode.Open)
-            lDataSet.ReadXml(fReader)
-            fReader.Close()
+            Using fReader As New System.IO.FileStream(Application.StartupPath & "/ObreRixDefaultValue.xml", IO.FileMode.Open)
+                lDataSet.ReadXml(fReader)
+            End Using
         Catch exc As Exception
         End Try
 
