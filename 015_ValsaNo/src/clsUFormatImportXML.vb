@@ -124,9 +124,9 @@ Partial Public Class clsUFormatImportXML
 
                 Else
 
-                    ' The file is kept only when the failure came from the backup being newer than
-                    ' the program.
-                    If blnBackUpFileHighErr = False Then
+                    ' Only the unpacked XML of a compressed backup is removed, and it is kept when
+                    ' the failure came from the backup being newer than the program.
+                    If blnBackUpFileHighErr = False AndAlso blnGotBackUpFileCompress = True Then
                         File.Delete(strFileLocation)
                     End If
 
@@ -273,7 +273,7 @@ Partial Public Class clsUFormatImportXML
                     End If
 
                     'Then Need To Reformat XML Data Column From All Greater Version
-                    drImportAll = .Select("PatchVersion >= '" & strCurrentVer & "'", "Code")
+                    drImportAll = Array.FindAll(.Select("", "Code"), Function(r As DataRow) clsLogin.CompareVersion(r("PatchVersion").ToString(), strCurrentVer) >= 0)
 
                     If drImportAll.Length > 0 Then
 
