@@ -77,10 +77,11 @@ Partial Public Class clsTrxTBRawDataConveter : Inherits clsData
 
 
             'Rounding Diff 
+            Dim xlApp As Excel.Application = Nothing
+            Dim xlWorkBook As Excel.Workbook = Nothing
             Try
 
-                Dim xlApp As Excel.Application = New Excel.ApplicationClass
-                Dim xlWorkBook As Excel.Workbook
+                xlApp = New Excel.ApplicationClass
                 Dim xlSheet As Excel.Worksheet
                 xlSheet = New Excel.WorksheetClass
 
@@ -94,7 +95,7 @@ Partial Public Class clsTrxTBRawDataConveter : Inherits clsData
                 If iIndex = -1 Then
                     sFileName = sFileName & ".xls"
                 End If
-                strPath = strExportLocation & "\" & sPrefix & " - " & sFileName
+                strPath = strExportLocation & "\" & If(sPrefix <> "", sPrefix & " - ", "") & sFileName
                 xlWorkBook = xlApp.Workbooks.Open(strPath)
 
 
@@ -230,14 +231,12 @@ Partial Public Class clsTrxTBRawDataConveter : Inherits clsData
         FileStream = New System.IO.FileStream(strPath, System.IO.FileMode.Create)
 
         Try
-            ' A write error is swallowed, and the stream and viewer are still released.
+            ' A write error goes to the caller, and the viewer and stream are still released;
+            ' Dispose flushes the stream and closes it even when that flush fails.
             FileStream.Write(bytes, 0, bytes.Length)
-        Catch ex As Exception
-
         Finally
-            FileStream.Flush()
-            FileStream.Dispose()
             RptViewer.Dispose()
+            FileStream.Dispose()
         End Try
     End Function
 
@@ -530,6 +529,7 @@ Partial Public Class clsTrxTBRawDataConveter : Inherits clsData
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
