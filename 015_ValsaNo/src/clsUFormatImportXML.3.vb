@@ -302,11 +302,10 @@ Partial Public Class clsUFormatImportXML
                     Dim newRow As DataRow
 
                     newRow = .NewRow
-                    ' The new code is the current row count, which assumes the existing codes run
-                    ' 0 to n-1. For example, with 5 rows the code is 5. The 'JournalOCIMi' insert
-                    ' below reads the count after this Add, so the two new rows get different
-                    ' codes, 5 and 6.
-                    newRow.Item("Fin_JournalMaster_Code") = .Rows.Count
+                    ' The new code is one above the highest existing code. For example, with codes
+                    ' 0 to 4 the code is 5. The 'JournalOCIMi' insert below reads the highest code
+                    ' after this Add, so the two new rows get different codes, 5 and 6.
+                    newRow.Item("Fin_JournalMaster_Code") = CInt(IsDBNumberNull(.Compute("MAX(Fin_JournalMaster_Code)", ""))) + 1
                     ' GroupCode is taken from the first M_GroupProfile row. That table must hold
                     ' at least one row.
                     newRow.Item("GroupCode") = lDataset.Tables(lDataset.Tables.IndexOf("M_GroupProfile")).Rows(0).Item("GroupCode")
@@ -328,7 +327,7 @@ Partial Public Class clsUFormatImportXML
                     Dim newRow As DataRow
 
                     newRow = .NewRow
-                    newRow.Item("Fin_JournalMaster_Code") = .Rows.Count
+                    newRow.Item("Fin_JournalMaster_Code") = CInt(IsDBNumberNull(.Compute("MAX(Fin_JournalMaster_Code)", ""))) + 1
                     newRow.Item("GroupCode") = lDataset.Tables(lDataset.Tables.IndexOf("M_GroupProfile")).Rows(0).Item("GroupCode")
                     newRow.Item("Prefix") = "OCIMI"
                     newRow.Item("RunningNo") = 1
