@@ -1407,8 +1407,8 @@ Public Class clsWBudgetProcessTB
 
     ''' <summary>
     ''' Lists every sheet code that has no Trx_COAMap entry for the entity, shows the list in
-    ''' dgvErrorlist when one is given, and returns False if any code is missing. Errors return
-    ''' False without a message.
+    ''' dgvErrorlist when one is given, and returns False if any code is missing. An error, such
+    ''' as a failed map query, is shown and returns False.
     ''' </summary>
     Public Function gf_TBValidation(ByRef dgvImportedTB As DrateTix.FMerge_DataGridViewEntry,
                                     ByRef lExcelDataset As DataSet, ByRef dgvErrorlist As DrateTix.FMerge_DataGridView, ByRef blnIsMultiplePeriod As Boolean, ByRef cboEntity As DrateTix.FMerge_LookUp, ByRef label19 As Label) As Boolean
@@ -1477,7 +1477,7 @@ Public Class clsWBudgetProcessTB
             Return gf_TBValidation
         Catch ex As Exception
             gf_TBValidation = False
-
+            gclsError.gf_ErrorHandler(ex, True)
             Exit Function
         End Try
 
@@ -1489,7 +1489,7 @@ Public Class clsWBudgetProcessTB
             sSql = "SELECT * FROM Trx_COAMap WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "' AND EntityCode = '" & cboEntity.Text("Fin_Entity_Main_Code") & "'"
             dsMap = gf_ExecuteDataset(sSql)
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
