@@ -152,8 +152,7 @@ Partial Public Class clsImport
         Try
             doc.Load(sLocation)
         Catch exc As Exception
-            Console.WriteLine(exc.Message)
-
+            Throw
         End Try
 
         'Predefine length of Password

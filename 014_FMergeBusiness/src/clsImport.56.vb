@@ -256,7 +256,7 @@ Partial Public Class clsImportGroup
         Try
             xmlDoc.Load(sLocation)
         Catch e As Exception
-            Console.WriteLine(e.Message)
+            Throw
         End Try
 
         sPassword = CheckPassword(sPassword)
