@@ -205,7 +205,7 @@ Public Class clsAutomationDCFCat
             ' C:\Data\DCF becomes C:\Data\DCF.xls, while C:\Data\DCF.xlsx is unchanged.
             Dim FileType As Integer = 0
             'Get the excel file type
-            FileType = sDataPath.IndexOf(".xls")
+            FileType = sDataPath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             'If the path does not contains .xls then add it to the end of path
             If FileType <> -1 Then
             Else

@@ -136,7 +136,7 @@ Public Class clsAutomationDEETemptPack
             gf_BuildImportDataTable(dtblDEETempPackMain, dtblDEETempPackDetail, dtblDEETemptPackType, dtblDEETemptPackTypeDataSource)
             blnDEETempPackWSExist = False
             iStartPos = 0
-            iStartPos = strLoc.IndexOf(".xls")
+            iStartPos = strLoc.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iStartPos = -1 Then strLoc = strLoc & ".xls"
             If clsExtended.gf_ValidateExcelFileIsOpen(strLoc, lErrMessage) = False Then
                 gclsError.gf_ErrorHandler(lErrMessage, System.Windows.Forms.MessageBoxButtons.OK, MessageBoxIcon.Error, True)

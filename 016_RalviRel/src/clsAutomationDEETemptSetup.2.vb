@@ -119,9 +119,9 @@ Partial Public Class clsAutomationDEETemptSetup
 
             strErr = ""
             intIsExcel = 0
-            ' IndexOf is case-sensitive and matches ".xls" anywhere in the path. "Setup" becomes
-            ' "Setup.xls", "Setup.xlsx" is left as is, and "Setup.XLS" becomes "Setup.XLS.xls".
-            intIsExcel = strDefaultLoc.IndexOf(".xls")
+            ' IndexOf ignores case and matches ".xls" anywhere in the path. "Setup" becomes
+            ' "Setup.xls", while "Setup.xlsx" and "Setup.XLS" are left as is.
+            intIsExcel = strDefaultLoc.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If intIsExcel = -1 Then
                 strDefaultLoc &= ".xls"
