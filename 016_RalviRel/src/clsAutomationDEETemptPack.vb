@@ -1570,6 +1570,7 @@ Public Class clsAutomationDEETemptPack
         Catch ex As Exception
             xlapp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(xlapp, xlworkbook)
+            Throw
         End Try
     End Function
 
