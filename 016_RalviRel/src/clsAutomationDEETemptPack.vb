@@ -859,7 +859,7 @@ Public Class clsAutomationDEETemptPack
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedDEETemptPackCodeDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -891,7 +891,7 @@ Public Class clsAutomationDEETemptPack
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedDEETemptPackCodeDescDuplicated = False
+            Throw
         End Try
     End Function
 
