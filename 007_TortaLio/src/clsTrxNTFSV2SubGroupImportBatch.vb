@@ -421,7 +421,7 @@ Public Class clsTrxNTFSV2SubGroupImportBatch
             If CType(dgvDetail.Rows(intRow).Cells("Select").Value, Boolean) = False Then Exit Function
 
             sFilePath = strDirectory & "\" & dgvDetail.Rows(intRow).Cells("FileName").Value
-            If sFilePath.IndexOf(".xls") = -1 Then sFilePath = sFilePath & ".xls"
+            If sFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase) = -1 Then sFilePath = sFilePath & ".xls"
             sEntityCode = dgvDetail.Rows(intRow).Cells("Fin_Entity_Main_Code").Value
             sEntity = dgvDetail.Rows(intRow).Cells("Description").Value
 

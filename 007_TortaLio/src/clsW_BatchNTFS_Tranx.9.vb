@@ -152,7 +152,7 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
                             ' so only names without it get the extension. For example,
                             ' "Entity01" becomes "Entity01.xls" and "Entity01.xlsx" is left as
                             ' is.
-                            index2 = strSourceFileName.IndexOf(".xls")
+                            index2 = strSourceFileName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
                             If index2 = -1 Then
                                 strSourceFileName = strSourceFileName & ".xls"
                             End If

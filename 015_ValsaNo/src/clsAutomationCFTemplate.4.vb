@@ -119,7 +119,7 @@ Partial Public Class clsAutomationCFTemplate
             ' "C:\data\template" becomes "C:\data\template.xls", while "template.xlsx" and
             ' "template.XLS" match differently: the first is left alone and the second gets ".xls"
             ' appended.
-            iPos = sFileName.IndexOf(".xls")
+            iPos = sFileName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iPos = -1 Then
                 sFileName = sFileName & ".xls"

@@ -239,7 +239,7 @@ Partial Public Class clsAutomationIntercoOffset
             ' IndexOf matches ".xls" anywhere in the path, so ".xlsx" names are left as they are.
             ' Only a name without ".xls" gets the extension, e.g. "Entity01" becomes
             ' "Entity01.xls".
-            intCount = txtFilePath.Text.IndexOf(".xls")
+            intCount = txtFilePath.Text.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intCount = -1 Then
                 txtFilePath.Text = txtFilePath.Text & ".xls"
             End If

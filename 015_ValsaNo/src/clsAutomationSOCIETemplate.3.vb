@@ -195,7 +195,7 @@ Partial Public Class clsAutomationSOCIETemplate
             ' Appends ".xls" only when the path has no ".xls" anywhere. For example, "socie"
             ' becomes "socie.xls", while "socie.xlsx" is left unchanged because it contains
             ' ".xls".
-            iPos = sFilePath.IndexOf(".xls")
+            iPos = sFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iPos = -1 Then
                 sFilePath = sFilePath & ".xls"
             End If

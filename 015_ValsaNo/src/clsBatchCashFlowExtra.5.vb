@@ -136,9 +136,9 @@ Partial Public Class clsBatchCashFlowExtra
             intPos = 0
             Dim strStateMent As String = ""
 
-            ' IndexOf is case-sensitive, so a name ending ".XLS" still gets ".xls" appended. A
-            ' name containing ".xlsx" already contains ".xls" and is left unchanged.
-            intPos = txtFileName.Text.IndexOf(".xls")
+            ' The match ignores case. A name containing ".xlsx" already contains ".xls" and is
+            ' left unchanged.
+            intPos = txtFileName.Text.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intPos = -1 Then 'add file format to file name
                 txtFileName.Text = txtFileName.Text & ".xls"
             End If

@@ -86,7 +86,7 @@ Public Class clsIntercoOffsetSubGroupBatch
 
 
             Dim pos As Integer = 0
-            pos = txtFileName.Text.IndexOf(".xls")
+            pos = txtFileName.Text.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             ' IndexOf(".xls") also matches ".xlsx", so only names with neither extension get one.
             ' For example, "Book1" becomes "Book1.xls" and "Book1.xlsx" is left as it is.
             If pos = -1 Then txtFileName.Text = txtFileName.Text & ".xls"

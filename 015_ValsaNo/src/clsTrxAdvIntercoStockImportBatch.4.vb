@@ -74,7 +74,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
 
             ' Any name that already contains ".xls" anywhere, ".xlsx" included, is left as it is.
             ' Otherwise ".xls" is appended, so a name with no extension gets one.
-            intCheckExtension = CInt(fileExcel.Text.IndexOf(".xls"))
+            intCheckExtension = CInt(fileExcel.Text.IndexOf(".xls", StringComparison.OrdinalIgnoreCase))
             If intCheckExtension = -1 Then
                 fileExcel.Text &= ".xls"
             End If

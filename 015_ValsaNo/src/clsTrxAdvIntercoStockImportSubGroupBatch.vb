@@ -104,8 +104,8 @@ Public Class clsTrxAdvIntercoStockImportSubGroupBatch
 
             intExtraCharPos = 0
             ' Any name that already contains ".xls", including ".xlsx", is left as it is. Only
-            ' names without it get ".xls" appended. The search is case-sensitive.
-            intExtraCharPos = txtFileNme.Text.IndexOf(".xls")
+            ' names without it get ".xls" appended. The search ignores case.
+            intExtraCharPos = txtFileNme.Text.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intExtraCharPos = -1 Then txtFileNme.Text = txtFileNme.Text & ".xls"
 
             blnFoundSellingWS = False

@@ -549,7 +549,7 @@ Public Class clsTrxCompareTBBatch
             Dim sCheckFileExtension As Integer = 0
             ' ".xlsx" also contains ".xls", so both extensions pass unchanged. A name with neither
             ' gets ".xls" appended.
-            sCheckFileExtension = tbForFileName.Text.IndexOf(".xls") ''Check both .xls and .xlsx
+            sCheckFileExtension = tbForFileName.Text.IndexOf(".xls", StringComparison.OrdinalIgnoreCase) ''Check both .xls and .xlsx
             If sCheckFileExtension = -1 Then
                 tbForFileName.Text = tbForFileName.Text & ".xls"
             End If

@@ -1015,7 +1015,7 @@ Public Class clsTrxRJESpecifyBalBatch
             Dim intIndex As Integer = 0
             ' Any name that already contains ".xls" is used as is, including ".xlsx" names. Only
             ' names without it get ".xls" appended, so "ABC" becomes "ABC.xls".
-            intIndex = txtLocation.Text.IndexOf(".xls")
+            intIndex = txtLocation.Text.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intIndex = -1 Then txtLocation.Text = txtLocation.Text & ".xls"
             If gf_ValidateExcelFileIsOpen(txtLocation.Text, strFileName) = False Then
                 gclsError.gf_ErrorHandler(strFileName, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Hand, True)

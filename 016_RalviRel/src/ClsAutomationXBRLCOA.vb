@@ -106,7 +106,7 @@ Public Class clsAutomationXBRLCOA
                        dtblXBRLLinkageCOA, _
                        dtblXBRLLinkageExceptionRow)
 
-            iCheckingResult = CType(lEngineFilePath, String).IndexOf(".xls")
+            iCheckingResult = CType(lEngineFilePath, String).IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iCheckingResult = -1 Then
                 lEngineFilePath = lEngineFilePath & ".xls"

@@ -130,7 +130,7 @@ Public Class clsAutomationNTFSTranxCNV
 
             ' Validate Excel file to be imported
             intExtOpen = 0
-            intExtOpen = strDefaultLoc.IndexOf(".xls")
+            intExtOpen = strDefaultLoc.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intExtOpen = -1 Then
                 strDefaultLoc = strDefaultLoc & ".xls"
             End If

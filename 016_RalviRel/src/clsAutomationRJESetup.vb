@@ -179,7 +179,7 @@ Public Class clsAutomationRJESetup
             Dim iPos As Integer = 0
             ' Any path that does not contain ".xls" gets it appended, so "C:\Data\RJE" becomes
             ' "C:\Data\RJE.xls". A ".xlsx" path already contains ".xls" and is left as it is.
-            iPos = strExcelPath.IndexOf(".xls")
+            iPos = strExcelPath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iPos = -1 Then
                 strExcelPath = strExcelPath & ".xls"

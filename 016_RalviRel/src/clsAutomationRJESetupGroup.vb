@@ -140,9 +140,9 @@ Public Class clsAutomationRJESetupGroup
             blnValidateRJESetupGroupDetailSheet = False
 
             Dim iFindDot As Integer = 0
-            ' The match is case-sensitive and can be anywhere in the path. ".xlsx" also counts as
+            ' The match ignores case and can be anywhere in the path. ".xlsx" also counts as
             ' found, and any other path gets ".xls" appended.
-            iFindDot = strFilePath.IndexOf(".xls")
+            iFindDot = strFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iFindDot = -1 Then
                 strFilePath = strFilePath + ".xls"

@@ -206,7 +206,7 @@ Public Class clsAutomationSOCIESub
 
             ' IndexOf is case-sensitive and matches anywhere in the path. So "book.xlsx" counts as
             ' already having an extension, and ".xls" is appended only when the text is absent.
-            iPosS = sPathName.IndexOf(".xls")
+            iPosS = sPathName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iPosS = -1 Then
                 sPathName = sPathName & ".xls"
             End If

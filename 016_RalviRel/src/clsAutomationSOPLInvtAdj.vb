@@ -107,7 +107,7 @@ Public Class clsAutomationSOPLInvtAdj
 
             'Check whether excel file extension is entered, if not, add as xls
             Dim intChar As Integer = 0
-            intChar = strExcelFileName.IndexOf(".xls")
+            intChar = strExcelFileName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intChar = -1 Then
                 strExcelFileName = strExcelFileName & ".xls"
             End If

@@ -139,7 +139,7 @@ Public Class clsAutomationSOPLInvtAdjGrp
             iIndex = 0
             ' A path that already contains ".xls" anywhere, ".xlsx" included, is left unchanged.
             ' Any other path gets ".xls" appended.
-            iIndex = strFileName.IndexOf(".xls")
+            iIndex = strFileName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iIndex = -1 Then
                 strFileName = strFileName & ".xls"

@@ -157,10 +157,9 @@ Public Class clsAutomationSmallExclList
 
             Dim iLenghtOfExcelFileName As Integer = 0
 
-            ' IndexOf is case-sensitive and searches the whole path. "C:\Data\List" becomes
-            ' "C:\Data\List.xls", "C:\Data\List.xlsx" is left as it is, and "C:\Data\LIST.XLS"
-            ' becomes "C:\Data\LIST.XLS.xls".
-            iLenghtOfExcelFileName = strDefaultLocation.IndexOf(".xls")
+            ' IndexOf ignores case and searches the whole path. "C:\Data\List" becomes
+            ' "C:\Data\List.xls"; "C:\Data\List.xlsx" and "C:\Data\LIST.XLS" are left as they are.
+            iLenghtOfExcelFileName = strDefaultLocation.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iLenghtOfExcelFileName = -1 Then
                 strDefaultLocation = strDefaultLocation & ".xls"

@@ -138,7 +138,7 @@ Public Class clsAutomationXBRLCat
 
             'check whether xls already included in the txtDefaultLoc
             intIndex = 0
-            intIndex = strPath.IndexOf(".xls")
+            intIndex = strPath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intIndex = -1 Then
                 strPath &= ".xls"
             End If

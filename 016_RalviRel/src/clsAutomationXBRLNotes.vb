@@ -148,7 +148,7 @@ Partial Public Class clsAutomationXBRLNotes
             ' Any path that already contains ".xls" is left as it is, including ".xlsx". The match
             ' is case-sensitive, so "Book.XLS" becomes "Book.XLS.xls" and "Notes" becomes
             ' "Notes.xls".
-            iIndexFound = txtFilePath.IndexOf(".xls")
+            iIndexFound = txtFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iIndexFound = -1 Then
                 txtFilePath = txtFilePath & ".xls"
             End If

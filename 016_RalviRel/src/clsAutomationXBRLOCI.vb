@@ -129,7 +129,7 @@ Public Class clsAutomationXBRLOCI
             ' A path without ".xls" gets it appended, so "C:\Data\Book" becomes
             ' "C:\Data\Book.xls". Any path already containing ".xls", ".xlsx" included, is kept as
             ' typed.
-            nPosition = sOriPath.IndexOf(".xls")
+            nPosition = sOriPath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If nPosition = -1 Then
                 sOriPath = sOriPath & ".xls"
             End If

@@ -120,7 +120,7 @@ Public Class clsAutomationXBRLSOCIE
             Dim dtExceptionRow As New DataTable
             Call gf_BuildImportDataTable(dtLinkageMain, dtLinkageExtra, dtLinkageSOCIE, dtExceptionCol, dtExceptionRow)
 
-            If sOriPath.IndexOf(".xls") = -1 Then
+            If sOriPath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase) = -1 Then
                 sOriPath = sOriPath & ".xls"
             End If
             If gf_ValidateExcelFileIsOpen(sOriPath, sErrMsg) = False Then

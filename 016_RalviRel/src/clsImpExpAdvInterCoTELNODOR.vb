@@ -273,7 +273,7 @@ Public Class clsImpExpAdvInterCoTELNODOR
             ' Any path containing ".xls" anywhere, including ".xlsx", is used unchanged. Only a
             ' path without it gets ".xls" added, so "Book1" becomes "Book1.xls" but "Book1.xlsx"
             ' stays as typed.
-            intEndofOrContains = ssPath.IndexOf(".xls")
+            intEndofOrContains = ssPath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intEndofOrContains = -1 Then
                 '.xls is not specified in the filename
                 ssPath = ssPath & ".xls"

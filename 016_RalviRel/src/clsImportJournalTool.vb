@@ -317,9 +317,9 @@ Partial Public Class clsImportJournalTool
             'if not then add .xls at the end
 
             Dim intPrev As Integer = 0
-            ' The search is case-sensitive and matches anywhere in the path, so ".xlsx" is kept as
-            ' it is, but ".XLS" gets ".xls" appended.
-            intPrev = StrFilePath.IndexOf(".xls")
+            ' The search ignores case and matches anywhere in the path, so ".xlsx" and ".XLS" are
+            ' kept as they are.
+            intPrev = StrFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intPrev = -1 Then
                 StrFilePath = StrFilePath & ".xls"
             End If

@@ -511,7 +511,7 @@ Public Class clsTrxTBFormatPL2RE
                 iLastRow = 0
                 ' ".xls" is appended only when the name lacks it. "abc" becomes "abc.xls", while
                 ' "abc.xlsx" already contains ".xls" and stays as it is.
-                iLastRow = txtImportFilePath.Text.IndexOf(".xls")
+                iLastRow = txtImportFilePath.Text.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
                 If iLastRow = -1 Then
                     txtImportFilePath.Text &= ".xls"
                 End If
@@ -1311,7 +1311,7 @@ Public Class clsTrxTBFormatPL2RE
                 Dim xlWorkBook As Excel.Workbook
                 Dim sFilePath As String = ""
                 Dim iLastRow As Integer = 0
-                iLastRow = sFileName.IndexOf(".xls")
+                iLastRow = sFileName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
                 If iLastRow = -1 Then
                     sFileName &= ".xls"
                 End If
