@@ -52,4 +52,21 @@ Public Class ImportRulesTests
         Assert.Equal("This is the linked transaction type. You are just allowed to define 0 or leave blank on this fields", dt.Rows(0)("ErrorMsg"))
     End Sub
 
+    <Fact>
+    Public Sub DcfCategoryDescriptionWithLeadingSpaceIsRejected()
+        Dim dt As DataTable = NewErrorLog("OriWorksheet")
+        Dim ds As New DataSet
+        Dim tbl As DataTable = ds.Tables.Add()
+        For Each sColumn As String In New String() {"CategoryCode", "CategoryDesc", "TranxDescCode", "TranxDesc"}
+            tbl.Columns.Add(sColumn)
+        Next
+        tbl.Rows.Add("C1", " Opex", "T1", "Tranx")
+
+        Dim args() As Object = {ds, dt, "DCF Category"}
+        Dim bResult As Object = GetType(clsAutomationDCFCat).GetMethod("pf_ImportDCFCatExcelValidation", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(New clsAutomationDCFCat, args)
+
+        Assert.False(CBool(bResult))
+        Assert.Contains(dt.Rows.Cast(Of DataRow), Function(r) CStr(r("ColumnIndex")) = "B")
+    End Sub
+
 End Class
