@@ -138,6 +138,7 @@ Public Class clsAutomationNTFSTranxCNV
 
             If gf_ValidateExcelFileIsOpen(strDefaultLocTemp, strErrMsg) = False Then
                 gclsError.gf_ErrorHandler(strErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gclsExtended.gf_KillExcelProcess(AppXL, WbXL)
                 gf_ImportNTFSSubTranxCNV = False
                 Exit Function
             End If

@@ -215,6 +215,7 @@ Public Class clsAutomationSOCIESub
             ' shown to the user.
             If Not clsExtended.gf_ValidateExcelFileIsOpen(sPathName, strValidate) Then
                 gclsError.gf_ErrorHandler(strValidate, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(exclApp, exclWorkBook)
                 gf_ImportSOCIECategory = False
                 Exit Function
             End If

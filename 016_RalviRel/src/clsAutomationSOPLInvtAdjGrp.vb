@@ -148,6 +148,7 @@ Public Class clsAutomationSOPLInvtAdjGrp
             '   Validate file name is being opened
             If gf_ValidateExcelFileIsOpen(strFileName, strErrorMsg) = False Then
                 gclsError.gf_ErrorHandler(strErrorMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                Call gf_KillExcelProcess(objApp, objBook)
                 gf_ImportInvtAdjGrp = False
                 Exit Function
             End If

@@ -167,6 +167,7 @@ Public Class clsAutomationSmallExclList
 
             If Not clsExtended.gf_ValidateExcelFileIsOpen(strDefaultLocation, sStrErr) Then
                 gclsError.gf_ErrorHandler(sStrErr, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(xlApp, xlWb)
                 gf_ImportSmallBalExclListSetup = False
                 Exit Function
             End If

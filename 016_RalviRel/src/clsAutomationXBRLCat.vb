@@ -146,6 +146,7 @@ Public Class clsAutomationXBRLCat
             'Validate if XL files is opened
             If Not gf_ValidateExcelFileIsOpen(strPath, strErrMsg) Then
                 gclsError.gf_ErrorHandler(strErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
+                gf_KillExcelProcess(lXLApp, lXLWorkbook)
                 gf_ImportXBRLCategory = False
                 Exit Function
             End If

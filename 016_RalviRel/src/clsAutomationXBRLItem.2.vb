@@ -91,6 +91,7 @@ Partial Public Class clsAutomationXBRLItem
 
             If gf_ValidateExcelFileIsOpen(arrayValue, strFilePath) = False Then
                 gclsError.gf_ErrorHandler(strFilePath, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                Call gf_KillExcelProcess(objExcel, objWorkBk)
                 blnOpen = False
                 Exit Function
             Else

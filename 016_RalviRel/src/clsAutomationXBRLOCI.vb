@@ -137,6 +137,7 @@ Public Class clsAutomationXBRLOCI
             ' a file that is already open stops the import here.
             If FMergeBusiness.clsExtended.gf_ValidateExcelFileIsOpen(sOriPath, sErrMsg) = False Then
                 GlobalModule.gclsError.gf_ErrorHandler(sErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                FMergeBusiness.clsExtended.gf_KillExcelProcess(app, wkb)
                 gf_ImportXBRLLinkageOCI = False
                 Exit Function
             End If

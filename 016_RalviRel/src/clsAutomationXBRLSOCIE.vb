@@ -125,6 +125,7 @@ Public Class clsAutomationXBRLSOCIE
             End If
             If gf_ValidateExcelFileIsOpen(sOriPath, sErrMsg) = False Then
                 GlobalModule.gclsError.gf_ErrorHandler(sErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gf_KillExcelProcess(app, wkb)
                 Return False
             End If
 

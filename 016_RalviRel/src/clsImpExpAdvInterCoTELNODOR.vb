@@ -282,6 +282,7 @@ Public Class clsImpExpAdvInterCoTELNODOR
             ' is touched.
             If gf_ValidateExcelFileIsOpen(ssPath, sErrorMsg) = False Then
                 gclsError.gf_ErrorHandler(sErrorMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gf_KillExcelProcess(lEXCEL, lWorkbook)
                 blnOk = False
                 Exit Function
             End If

@@ -327,6 +327,7 @@ Partial Public Class clsImportJournalTool
             'Check whether the excel file is opened
             If gf_ValidateExcelFileIsOpen(StrFilePath, strError) = False Then
                 gclsError.gf_ErrorHandler(strError, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gf_KillExcelProcess(xlApp, xlBook)
                 Return False
             End If
 
