@@ -275,7 +275,7 @@ Public Class Trx_CFTranDescExtend_Batch
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
 
@@ -305,7 +305,7 @@ Public Class Trx_CFTranDescExtend_Batch
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
 
