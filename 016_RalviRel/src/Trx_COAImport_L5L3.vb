@@ -118,6 +118,7 @@ Public Class Trx_COAImport_L5L3
                 pclsTrxCOAImportL5L3.gf_Load(txtImportLocation, dgExcel)
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

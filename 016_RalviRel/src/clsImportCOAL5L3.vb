@@ -293,7 +293,7 @@ Public Class clsImportCOAL5L3
 
 
         Catch ex As Exception
-            'Do Nothing
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
