@@ -240,9 +240,6 @@ Public Class Trx_ConvertingRule_Batch
                     If OpenDialog.ShowDialog(Me) = DialogResult.OK Then
                         dgvDetails.Select()
                         .CurrentCell.Value = System.IO.Path.GetFileName(OpenDialog.FileName)
-                    Else
-                        ' Cancelling the picker clears the file name.
-                        .CurrentCell.Value = ""
                     End If
                 End If
             End If
@@ -278,7 +275,7 @@ Public Class Trx_ConvertingRule_Batch
     End Sub
 
     ''' <summary>
-    ''' Closes only when permission, validation and save all pass. Exceptions are swallowed and the
+    ''' Closes only when permission, validation and save all pass. Exceptions are reported and the
     ''' form stays open.
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
@@ -293,7 +290,7 @@ Public Class Trx_ConvertingRule_Batch
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -323,7 +320,7 @@ Public Class Trx_ConvertingRule_Batch
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -599,14 +596,14 @@ Public Class Trx_ConvertingRule_Batch
 
 #Region "Radio button"
     ''' <summary>
-    ''' Import mode shows Save &amp; Close and Delete again and unlocks the batch lookup and
+    ''' Import mode shows Save &amp; Close, Save &amp; New and Delete again and unlocks the batch lookup and
     ''' re-import. RuleCode and RuleDesc are touched only when the grid has more than 8 columns.
     ''' </summary>
     Private Sub rdnImport_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbtnImport.CheckedChanged
         If rbtnImport.Checked = True Then
             tlbBsForm.SuspendLayout()
             tlbBsForm.ShowSaveNCloseButton = True
-
+            tlbBsForm.ShowSaveNNewButton = True
             tlbBsForm.ShowDeleteButton = True
 
             chkReImport.Enabled = True
