@@ -104,6 +104,7 @@ Public Class Trx_FormatTB
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -132,6 +133,7 @@ Public Class Trx_FormatTB
 
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -283,6 +285,7 @@ Public Class Trx_FormatTB
                                 sFileExt = ExcelFile.Substring(ExcelFile.LastIndexOf("."))
                                 sTempFileName = ""
                                 sOutFileName = ""
+                                sError = ""
                                 ' One fixed temp name in the export folder is reused for every
                                 ' sheet of every file. That is why it is deleted after each sheet,
                                 ' on the early Exit For and after each file, before
