@@ -393,6 +393,7 @@ Public Class clsTrxLevel4Automation
             End If
         Catch ex As Exception
             gf_Load = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
