@@ -378,10 +378,8 @@ Public Class W_BatchNTFS_Tranx
                     If OpenDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                         .Select()
                         ' Only the file name is stored, without its folder, so the folder always
-                        ' comes from txtImportLocation. Cancelling the dialog clears the cell.
+                        ' comes from txtImportLocation. Cancelling the dialog keeps the cell.
                         .CurrentCell.Value = System.IO.Path.GetFileName(OpenDialog.FileName)
-                    Else
-                        .CurrentCell.Value = ""
                     End If
                 End With
             End If

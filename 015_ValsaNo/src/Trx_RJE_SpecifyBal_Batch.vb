@@ -498,10 +498,8 @@ Public Class Trx_RJE_SpecifyBal_Batch
                     If OpenDialog.ShowDialog(Me) = DialogResult.OK Then
                         .Select()
                         ' Only the file name is stored, not its folder. Cancelling the picker
-                        ' empties the cell.
+                        ' keeps the cell as it was.
                         .CurrentCell.Value = (Path.GetFileName(OpenDialog.FileName))
-                    Else
-                        .CurrentCell.Value = ""
                     End If
                 End With
             End If

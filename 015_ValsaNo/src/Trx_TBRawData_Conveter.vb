@@ -256,11 +256,8 @@ Public Class Trx_TBRawData_Conveter
                 If OpenDialog.ShowDialog(Me) = DialogResult.OK Then
                     dgvDetails.Select()
                     ' Only the file name is stored, not the folder, so the chosen file is tied to
-                    ' txtImportLocation. Cancelling the dialog empties the cell.
+                    ' txtImportLocation. Cancelling the dialog keeps the cell as it was.
                     .CurrentCell.Value = System.IO.Path.GetFileName(OpenDialog.FileName)
-                Else
-                    .CurrentCell.Value = ""
-
                 End If
 
             End If

@@ -716,9 +716,6 @@ Public Class W_Batch_CashFlow_Extra
                         ' Only the file name is stored. The folder always comes from
                         ' txtImportLocation.
                         .CurrentCell.Value = System.IO.Path.GetFileName(OpenDialog.FileName)
-                    Else
-                        ' Cancelling the dialog clears the cell, so any earlier file name is lost.
-                        .CurrentCell.Value = ""
                     End If
                 End With
 
