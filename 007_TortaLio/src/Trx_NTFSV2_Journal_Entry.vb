@@ -528,6 +528,7 @@ Public Class Trx_NTFSV2_Journal_Entry
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
     End Sub

@@ -319,6 +319,7 @@ Public Class Trx_NTFSV2_SubGrp_Comment
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
     End Sub

@@ -447,7 +447,7 @@ Public Class W_BatchNTFS_Tranx
         End If
     End Sub
     ''' <summary>
-    ''' The form closes only when rights, validation and save all succeed. Exceptions are swallowed
+    ''' The form closes only when rights, validation and save all succeed. Exceptions are reported
     ''' and the form stays open.
     ''' </summary>
     Private Sub tlbBsForm_SaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
@@ -469,6 +469,7 @@ Public Class W_BatchNTFS_Tranx
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     ''' <summary>
@@ -498,6 +499,7 @@ Public Class W_BatchNTFS_Tranx
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub

@@ -115,6 +115,7 @@ Partial Public Class M_InterCoDiv_Main
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
     End Sub

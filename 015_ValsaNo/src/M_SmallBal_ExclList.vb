@@ -301,7 +301,7 @@ Public Class M_SmallBal_ExclList
     End Sub
 
     ''' <summary>
-    ''' Also called from tabpDetails_Leave. Exceptions are swallowed, so a failed save leaves the
+    ''' Also called from tabpDetails_Leave. Exceptions are reported, and a failed save leaves the
     ''' form as it was.
     ''' </summary>
     Private Sub tlbBsForm_ToolBarbtnSaveNNew_Click() Handles tlbBsForm.ToolBarbtnSaveNNew_Click
@@ -340,6 +340,7 @@ Public Class M_SmallBal_ExclList
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -435,6 +435,7 @@ Public Class Trx_CF_SubGroupAcqDisp
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
     End Sub

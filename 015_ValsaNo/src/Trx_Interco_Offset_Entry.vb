@@ -501,6 +501,7 @@ Public Class Trx_Interco_Offset_Entry
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
 

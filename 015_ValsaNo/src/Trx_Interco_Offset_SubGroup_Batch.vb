@@ -241,6 +241,7 @@ Public Class Trx_Interco_Offset_SubGroup_Batch
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -263,6 +264,7 @@ Public Class Trx_Interco_Offset_SubGroup_Batch
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub

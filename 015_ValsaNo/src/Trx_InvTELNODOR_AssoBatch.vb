@@ -327,7 +327,7 @@ Public Class Trx_InvTELNODOR_AssoBatch
         If gf_CloseForm(Me, mblnDirty) = Windows.Forms.DialogResult.Yes Then tlbBsForm_SaveNClose_Click()
     End Sub
     Private Sub tlbBsForm_SaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
-        ' Exceptions are swallowed, so a failed save leaves the form open without a message.
+        ' Exceptions are reported, and a failed save leaves the form open.
         Try
             With pclsTrxInvtranSetupBatch
                 If .gf_ValidateUserSecurities(True) Then
@@ -337,6 +337,7 @@ Public Class Trx_InvTELNODOR_AssoBatch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
 
@@ -368,6 +369,7 @@ Public Class Trx_InvTELNODOR_AssoBatch
             Exit Sub
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
 

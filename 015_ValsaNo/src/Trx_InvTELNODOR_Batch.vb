@@ -349,7 +349,7 @@ Public Class Trx_InvTELNODOR_Batch
         End If
     End Sub
     ''' <summary>
-    ''' Exceptions are swallowed, so a failed save leaves the form open with no message from here.
+    ''' Exceptions are reported, and a failed save leaves the form open.
     ''' </summary>
     Private Sub tlbBsForm_SaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
         Try
@@ -365,6 +365,7 @@ Public Class Trx_InvTELNODOR_Batch
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -392,6 +393,7 @@ Public Class Trx_InvTELNODOR_Batch
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub

@@ -371,7 +371,9 @@ Public Class Trx_InvtranAsso_Batch
                     End If
                 End If
             End With
-        Catch ex As Exception : Finally
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+        Finally
         End Try
     End Sub
     Private Sub tlbBsForm_SaveNNew_Click() Handles tlbBsForm.ToolBarbtnSaveNNew_Click
@@ -396,7 +398,9 @@ Public Class Trx_InvtranAsso_Batch
                     End If
                 End If
             End With
-        Catch ex As Exception : Finally
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
+        Finally
         End Try
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click

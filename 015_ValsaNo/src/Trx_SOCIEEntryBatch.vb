@@ -363,7 +363,7 @@ Public Class Trx_SOCIEEntryBatch
         End If
     End Sub
     ''' <summary>
-    ''' The form closes only when security, validation and save all pass. Any exception is swallowed
+    ''' The form closes only when security, validation and save all pass. Any exception is reported
     ''' and leaves the form open with its edits.
     ''' </summary>
     Private Sub tlbBsForm_SaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
@@ -380,7 +380,7 @@ Public Class Trx_SOCIEEntryBatch
             End If
             clsClass = Nothing
         Catch ex As Exception
-            'do nothing
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -402,6 +402,7 @@ Public Class Trx_SOCIEEntryBatch
             End If
             clsClass = Nothing
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub

@@ -345,6 +345,7 @@ Public Class W_BatchAssociate_TBData
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -369,6 +370,7 @@ Public Class W_BatchAssociate_TBData
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
 

@@ -484,6 +484,7 @@ Public Class W_Batch_AdvIntercoAsso_UnrealProfit_ErrT
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub
@@ -507,6 +508,7 @@ Public Class W_Batch_AdvIntercoAsso_UnrealProfit_ErrT
                 End If
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub

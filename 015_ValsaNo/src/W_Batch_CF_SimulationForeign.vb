@@ -398,6 +398,7 @@ Public Class W_Batch_CF_SimulationForeign
             clsCFModule = Nothing
             Exit Sub
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 
@@ -431,6 +432,7 @@ Public Class W_Batch_CF_SimulationForeign
             clsCFModule = Nothing
             Exit Sub
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 

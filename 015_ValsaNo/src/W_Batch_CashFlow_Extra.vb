@@ -352,6 +352,7 @@ Public Class W_Batch_CashFlow_Extra
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 
@@ -384,6 +385,7 @@ Public Class W_Batch_CashFlow_Extra
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
 

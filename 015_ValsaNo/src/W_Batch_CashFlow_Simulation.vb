@@ -397,6 +397,7 @@ Public Class W_Batch_CashFlow_Simulation
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 
@@ -421,6 +422,7 @@ Public Class W_Batch_CashFlow_Simulation
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 

@@ -426,6 +426,7 @@ Public Class W_Batch_Forex_Movement
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 
@@ -451,6 +452,7 @@ Public Class W_Batch_Forex_Movement
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 

@@ -373,6 +373,7 @@ Public Class W_Batch_RptAdvInterco_Details
             End With 'pbusinessbatch
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 
@@ -405,6 +406,7 @@ Public Class W_Batch_RptAdvInterco_Details
             End With 'pbusinessbatch
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 
