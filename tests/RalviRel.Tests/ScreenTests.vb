@@ -11,4 +11,19 @@ Public Class ScreenTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ConvertingRuleImportModeShowsSaveAndNewAgainAfterExport()
+        Using frm As New Trx_ConvertingRule_Batch
+            Dim tlb As DrateTix.FMerge_Toolbar = CType(frm.Controls.Find("tlbBsForm", True)(0), DrateTix.FMerge_Toolbar)
+
+            CType(frm.Controls.Find("rbtnExport", True)(0), RadioButton).Checked = True
+            Assert.False(tlb.ShowSaveNNewButton)
+            CType(frm.Controls.Find("rbtnImport", True)(0), RadioButton).Checked = True
+
+            Assert.True(tlb.ShowSaveNCloseButton)
+            Assert.True(tlb.ShowSaveNNewButton)
+            Assert.True(tlb.ShowDeleteButton)
+        End Using
+    End Sub
+
 End Class
