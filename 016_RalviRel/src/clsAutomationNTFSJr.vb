@@ -92,7 +92,7 @@ Public Class clsAutomationNTFSJr
             gf_BuildImportDataTable(dtblNTFSJEAllocationMain, dtblNTFSJEAllocationDetail)
             iRows = 0
 
-            If sPath.IndexOf(".xls") = -1 Then
+            If sPath.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase) = -1 Then
                 sPath = sPath & ".xls"
             End If
 

@@ -135,7 +135,7 @@ Public Class clsAutomationNTFSSub
             ' Any path containing ".xls" is kept as typed, which includes ".xlsx". Only a path
             ' with no such text gets the extension added, for example "C:\data\cat" becomes
             ' "C:\data\cat.xls".
-            intPosition = sImportPath.IndexOf(".xls")
+            intPosition = sImportPath.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intPosition = -1 Then
                 sImportPath = sImportPath & ".xls"
             End If

@@ -123,7 +123,7 @@ Public Class clsAutomationNTFSSubCNV
             Call gf_BuildImportDataTable(dtblNTFSConversionRule, dtblNTFSSubCatConversion)
 
             iIndex = 0
-            iIndex = strOriPath.IndexOf(".xls")
+            iIndex = strOriPath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iIndex = -1 Then
                 strOriPath = strOriPath & ".xls"
             End If

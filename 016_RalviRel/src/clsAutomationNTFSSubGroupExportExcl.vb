@@ -151,7 +151,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
             intCharIndex = 0
             ' Looks for ".xls" anywhere in the path, so a name such as "book.xlsx" already
             ' contains it and is used unchanged.
-            intCharIndex = strFileName.IndexOf(".xls")
+            intCharIndex = strFileName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If intCharIndex = -1 Then
                 strFileName = strFileName & ".xls"

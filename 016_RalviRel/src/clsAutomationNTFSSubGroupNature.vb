@@ -139,9 +139,9 @@ Public Class clsAutomationNTFSSubGroupNature
             Dim iPos As Integer = 0
 
             ' Appends ".xls" only when the text contains ".xls" nowhere. The match is
-            ' case-sensitive and may be anywhere in the path: "C:\data\map" becomes
+            ' case-insensitive and may be anywhere in the path: "C:\data\map" becomes
             ' "C:\data\map.xls", while "map.xlsx" is left as it is.
-            iPos = lCellValue.IndexOf(".xls")
+            iPos = lCellValue.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iPos = -1 Then
                 lCellValue = lCellValue & (".xls")
             End If

@@ -101,7 +101,7 @@ Public Class clsAutomationNTFSTemplatePlan
             intCtr = 0
             ' IndexOf also matches ".xlsx", so such names are kept as they are. A name with no
             ' extension gets ".xls", for example "Pack" becomes "Pack.xls".
-            intCtr = sPathAndFile.IndexOf(".xls")
+            intCtr = sPathAndFile.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intCtr = -1 Then sPathAndFile = sPathAndFile & ".xls"
 
             'Check whether excel file is open

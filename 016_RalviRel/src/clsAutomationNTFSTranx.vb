@@ -87,10 +87,10 @@ Public Class clsAutomationNTFSTranx
 
             '---------- Uplaod File Here ----------
             Dim intIndexOfFileExt As Integer = 0
-            ' strDefaultLoc is an Object holding the trimmed path, so IndexOf and &= are resolved
+            ' strDefaultLoc is an Object holding the trimmed path, so &= is resolved
             ' at run time. A path with no ".xls" gets it appended, so "C:\data\Book" becomes
             ' "C:\data\Book.xls". Any path containing ".xls", including ".xlsx", is used as typed.
-            intIndexOfFileExt = CType(strDefaultLoc, Object).IndexOf(".xls")
+            intIndexOfFileExt = strDefaultLoc.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intIndexOfFileExt = -1 Then
                 strDefaultLoc &= ".xls"
             End If

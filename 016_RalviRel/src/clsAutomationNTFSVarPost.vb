@@ -114,10 +114,10 @@ Public Class clsAutomationNTFSVarPost
             gf_BuildImportDataTable(dtblNTFSVarPostMain, dtblNTFSVarPostDetail)
 
             ' ".xls" is appended only when the path contains no ".xls" anywhere, and the match
-            ' is case-sensitive. For example, "book" becomes "book.xls", while "book.xlsx" is
+            ' ignores case. For example, "book" becomes "book.xls", while "book.xlsx" is
             ' left as it is.
             Dim iPos As Integer = 0
-            iPos = sFilePath.IndexOf(".xls")
+            iPos = sFilePath.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iPos = -1 Then sFilePath &= ".xls"
 
             If FMergeBusiness.clsExtended.gf_ValidateExcelFileIsOpen(sFilePath, sErrLine) = False Then

@@ -162,7 +162,7 @@ Public Class clsAutomationOCITranx
 
             lindex = 0
             'Check for .xls electronic file
-            lindex = strFilePath.IndexOf(".xls")
+            lindex = strFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If (lindex = -1) Then
                 strFilePath = strFilePath & ".xls"
             End If

@@ -107,7 +107,7 @@ Public Class clsAutomationSOCIETranx
             Dim iTemp As Integer = 0
             ' Any path already containing ".xls", including ".xlsx", is left as it is.
             ' Otherwise ".xls" is appended, so "C:\Temp\Book" becomes "C:\Temp\Book.xls".
-            iTemp = txtDefaultLocDummy.IndexOf(".xls")
+            iTemp = txtDefaultLocDummy.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iTemp = -1 Then
                 txtDefaultLocDummy &= ".xls"
