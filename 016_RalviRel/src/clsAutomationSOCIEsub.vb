@@ -204,7 +204,7 @@ Public Class clsAutomationSOCIESub
             '===================================================================================
             Dim iPosS As Integer = 0
 
-            ' IndexOf is case-sensitive and matches anywhere in the path. So "book.xlsx" counts as
+            ' The match ignores case and is anywhere in the path. So "book.xlsx" counts as
             ' already having an extension, and ".xls" is appended only when the text is absent.
             iPosS = sPathName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iPosS = -1 Then

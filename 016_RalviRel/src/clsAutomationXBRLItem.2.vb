@@ -82,7 +82,7 @@ Partial Public Class clsAutomationXBRLItem
 
             '**Fucntion: Excel\Wb validation checking
             Dim intDotPosition As Integer = 0
-            ' Only the exact text ".xls" is searched. "C:\Map\Items" becomes "C:\Map\Items.xls",
+            ' ".xls" is searched in any case. "C:\Map\Items" becomes "C:\Map\Items.xls",
             ' while "Items.xlsx" is left unchanged because it already contains ".xls".
             intDotPosition = CType(arrayValue, Object).IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intDotPosition = -1 Then

@@ -146,7 +146,7 @@ Partial Public Class clsAutomationXBRLNotes
             'Check for .xls extension
             Dim iIndexFound As Integer = 0
             ' Any path that already contains ".xls" is left as it is, including ".xlsx". The match
-            ' is case-sensitive, so "Book.XLS" becomes "Book.XLS.xls" and "Notes" becomes
+            ' ignores case, so "Book.XLS" is kept and "Notes" becomes
             ' "Notes.xls".
             iIndexFound = txtFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iIndexFound = -1 Then
