@@ -114,6 +114,7 @@ Public Class clsAutomationSOPLInvtAdj
 
             If gf_ValidateExcelFileIsOpen(strExcelFileName, ls) = False Then
                 gclsError.gf_ErrorHandler(ls, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gf_KillExcelProcess(xlsapp, xlsWbk)
                 gf_ImportSOPLInvtAdjSetup = False
                 Exit Try
             End If

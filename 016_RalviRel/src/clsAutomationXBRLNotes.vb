@@ -157,6 +157,7 @@ Partial Public Class clsAutomationXBRLNotes
             If clsExtended.gf_ValidateExcelFileIsOpen(txtFilePath, lstrFilePath) = False Then
                 'If file is open
                 gclsError.gf_ErrorHandler(lstrFilePath, , , True)
+                clsExtended.gf_KillExcelProcess(objExcelApp, objExcelWorkbook)
                 lblnOutput = False
                 Exit Try
             End If
