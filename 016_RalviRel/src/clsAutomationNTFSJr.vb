@@ -1835,6 +1835,7 @@ lblExist:
         Catch ex As Exception
             objApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(objApp, objWb)
+            Throw
         End Try
 
     End Function

@@ -1495,6 +1495,7 @@ Public Class clsAutomationNTFSSubCNV
         Catch ex As Exception
             xlApp.DisplayAlerts = False
             Call clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
+            Throw
         End Try
 
     End Function

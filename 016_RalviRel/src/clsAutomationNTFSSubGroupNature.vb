@@ -1935,7 +1935,7 @@ Public Class clsAutomationNTFSSubGroupNature
 
     ''' <summary>
     ''' Reopens the exported file to rename and label its sheets, then saves it. Any error is
-    ''' caught, and Excel is shut down in either case.
+    ''' passed on to the caller, and Excel is shut down in either case.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, ByRef strFileName As String) As Boolean
 
@@ -1996,6 +1996,7 @@ Public Class clsAutomationNTFSSubGroupNature
         Catch ex As Exception
             pExcelAppClass.DisplayAlerts = False
             Call gf_KillExcelProcess(pExcelAppClass, pExcelWorkBook)
+            Throw
         End Try
     End Function
 

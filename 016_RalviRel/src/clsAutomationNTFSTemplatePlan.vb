@@ -1173,7 +1173,7 @@ Public Class clsAutomationNTFSTemplatePlan
     ''' <summary>
     ''' This expects the report output to contain Sheet1 with pack data and Sheet2 with the template
     ''' listing. Sheet1 gets the import sheet name so the file can be imported again. Any error
-    ''' closes Excel and is not reported.
+    ''' closes Excel and is passed on to the caller.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, _
                                             ByRef strFileName As String) As Boolean
@@ -1225,6 +1225,7 @@ Public Class clsAutomationNTFSTemplatePlan
         Catch ex As Exception
             LExcel.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(LExcel, LWb)
+            Throw
         End Try
     End Function
 

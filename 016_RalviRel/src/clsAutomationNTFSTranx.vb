@@ -2150,6 +2150,7 @@ Public Class clsAutomationNTFSTranx
         Catch ex As Exception
             CType(objExcel, Excel._Application).DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(objExcel, objWB)
+            Throw
         End Try
     End Function
 #End Region

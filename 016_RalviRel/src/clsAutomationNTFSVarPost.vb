@@ -1877,7 +1877,7 @@ Public Class clsAutomationNTFSVarPost
     ''' <summary>
     ''' Expects the report output to hold sheets Sheet1 to Sheet7. Sheet1 is renamed to the
     ''' import sheet name, so a filled-in template can be imported as it is. Any failure is
-    ''' swallowed, and the function returns False.
+    ''' passed on to the caller after Excel is closed.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, ByRef strFileName As String) As Boolean
 
@@ -1986,6 +1986,7 @@ Public Class clsAutomationNTFSVarPost
         Catch ex As Exception
             xlApp.DisplayAlerts = False
             FMergeBusiness.clsExtended.gf_KillExcelProcess(xlApp, xlWkb)
+            Throw
         End Try
 
     End Function

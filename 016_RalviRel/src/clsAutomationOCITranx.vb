@@ -1749,6 +1749,7 @@ Public Class clsAutomationOCITranx
         Catch ex As Exception
             xlApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(xlApp, xlWb)
+            Throw
         End Try
     End Function
 

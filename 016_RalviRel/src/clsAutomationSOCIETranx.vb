@@ -1569,6 +1569,7 @@ Public Class clsAutomationSOCIETranx
             ' If anything failed above then kill the excel process
             xlApp.DisplayAlerts = False
             gf_KillExcelProcess(xlApp, xlWorkBook)
+            Throw
         End Try
     End Function
 #End Region
