@@ -1143,8 +1143,8 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                                  ByRef sFin_Notes_ConversionNotes_Code As String) As Boolean
         ' Looks for a template conversion in the current group that matches all five values
         ' exactly. On a hit it returns True and writes the key to
-        ' sFin_Notes_ConversionNotes_Code. On a miss or an exception, the output keeps its
-        ' earlier value, so the caller has to reset it first.
+        ' sFin_Notes_ConversionNotes_Code. On a miss, the output keeps its earlier value, so
+        ' the caller has to reset it first. An exception is passed on to the caller.
         Dim tDataSet As DataSet
         Dim sSQLCmd As String = ""
         Dim sConvRuleCode As String
@@ -1195,7 +1195,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             End With
 
         Catch ex As Exception
-            gf_ValidatedConversionNotes = False
+            Throw
 
         End Try
 
@@ -1213,7 +1213,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
         ' Returns True when, under the same rule code and description, a template conversion
         ' already has this code with another description. Example: stored CR01 / Sales with T1
         ' / Cash, and a sheet row CR01 / Sales with T1 / Bank, gives True. Records under other
-        ' rules are not considered. An exception returns False.
+        ' rules are not considered. An exception is passed on to the caller.
         Dim tDataSet As DataSet
         Dim sSQLCmd As String = ""
         Dim sConvRuleCode As String
@@ -1262,7 +1262,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             End With
 
         Catch ex As Exception
-            gf_ValidatedConversionNotesDuplicated = False
+            Throw
 
         End Try
 
@@ -1326,7 +1326,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             End With
 
         Catch ex As Exception
-            gf_ValidatedConversionNotesDescDuplicated = False
+            Throw
 
         End Try
 
@@ -1392,7 +1392,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             End With
 
         Catch ex As Exception
-            gf_ValidatedConversionNotesNotes = False
+            Throw
 
         End Try
 

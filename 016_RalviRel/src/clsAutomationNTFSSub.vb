@@ -1159,7 +1159,7 @@ Public Class clsAutomationNTFSSub
 
 
         Catch ex As Exception
-            gf_ValidatedNTFSSub = False
+            Throw
         End Try
     End Function
     ''' <summary>
@@ -1193,7 +1193,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSSubDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1228,7 +1228,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSSubDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1266,7 +1266,7 @@ Public Class clsAutomationNTFSSub
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSMainCat = False
+            Throw
         End Try
     End Function
     Private Function gf_ValidatedNTFSMaincatDuplicated(ByRef sCode As String, _
@@ -1297,7 +1297,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSMaincatDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1329,7 +1329,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSMainCatDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1401,7 +1401,7 @@ Public Class clsAutomationNTFSSub
 
 
         Catch ex As Exception
-            gf_ValidatedNTFSCatType = False
+            Throw
         End Try
     End Function
 
@@ -1433,7 +1433,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSTypeDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1465,7 +1465,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSTypeDescDuplicated = False
+            Throw
         End Try
     End Function
 

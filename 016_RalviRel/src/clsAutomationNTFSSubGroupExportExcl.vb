@@ -1090,8 +1090,8 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
     ''' <summary>
     ''' Returns True and sets sFin_Notes_Export_Excl_Code when this group already has an exclusion
-    ''' with exactly this code and description. When there is no match or an error occurs, it
-    ''' returns False and leaves the output untouched.
+    ''' with exactly this code and description. When there is no match, it returns False and
+    ''' leaves the output untouched; an error is passed on to the caller.
     ''' </summary>
     Private Function gf_ValidatedNTFSGrpExcl(ByRef sCode As String, ByRef sDesc As String, _
                                           ByRef sFin_Notes_Export_Excl_Code As String) As Boolean
@@ -1129,7 +1129,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
 
         Catch ex As Exception
-            gf_ValidatedNTFSGrpExcl = False
+            Throw
         End Try
     End Function
 
@@ -1169,7 +1169,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
 
         Catch ex As Exception
-            gf_ValidatedNTFSGrpExclDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1209,7 +1209,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
 
         Catch ex As Exception
-            gf_ValidatedNTFSGrpExclDescDuplicated = False
+            Throw
         End Try
     End Function
 

@@ -1235,13 +1235,13 @@ Public Class clsAutomationNTFSSubGroupNature
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSGrpNature = False
+            Throw
         End Try
     End Function
 
     ''' <summary>
     ''' True when the code is already stored in this group under a different description. A failing
-    ''' query returns False, the same as no conflict.
+    ''' query is passed on to the caller.
     ''' </summary>
     Private Function gf_ValidatedNTFSGrpNatureDuplicated(ByRef sCode As String, ByRef sDesc As String) As Boolean
 
@@ -1276,13 +1276,13 @@ Public Class clsAutomationNTFSSubGroupNature
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSGrpNatureDuplicated = False
+            Throw
         End Try
     End Function
 
     ''' <summary>
     ''' True when the description is already stored in this group under a different code. A failing
-    ''' query returns False.
+    ''' query is passed on to the caller.
     ''' </summary>
     Private Function gf_ValidatedNTFSGrpNatureDescDuplicated(ByRef sCode As String, ByRef sDesc As String) As Boolean
 
@@ -1317,7 +1317,7 @@ Public Class clsAutomationNTFSSubGroupNature
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSGrpNatureDescDuplicated = False
+            Throw
         End Try
     End Function
 

@@ -679,8 +679,7 @@ Public Class clsAutomationNTFSTemplatePlan
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSTemplatePack = False
-            Exit Function
+            Throw
         End Try
 
     End Function
@@ -727,8 +726,7 @@ Public Class clsAutomationNTFSTemplatePlan
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSTemplatePackDuplicated = False
-            Exit Function
+            Throw
         End Try
 
     End Function
@@ -775,8 +773,7 @@ Public Class clsAutomationNTFSTemplatePlan
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSTemplatePackDescDuplicated = False
-            Exit Function
+            Throw
         End Try
 
     End Function

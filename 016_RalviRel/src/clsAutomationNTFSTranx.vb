@@ -1220,9 +1220,8 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            ' A failed query returns False and leaves the key "", which is the same result as no
-            ' match.
-            gf_ValidatedNTFSTranxSub = False
+            ' A failed query is passed on to the caller.
+            Throw
         End Try
     End Function
 
@@ -1259,8 +1258,8 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            ' A query error returns False, which is the same result as finding no clash.
-            gf_ValidatedNTFSTranxSubDuplicated = False
+            ' A query error is passed on to the caller.
+            Throw
         End Try
     End Function
 
@@ -1297,7 +1296,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSTranxSubDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1335,7 +1334,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSTranxMain = False
+            Throw
         End Try
     End Function
 
@@ -1371,7 +1370,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSTranxMainDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1407,7 +1406,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSTranxMainDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1476,7 +1475,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSSection = False
+            Throw
         End Try
     End Function
 
@@ -1512,7 +1511,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSSectionDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1548,7 +1547,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSSectionDescDuplicated = False
+            Throw
         End Try
     End Function
 

@@ -1040,8 +1040,8 @@ Public Class clsAutomationNTFSVarPost
     ''' <summary>
     ''' Looks up the key of a stored setup by exact code and description in the current group,
     ''' and takes the first row if several match. The output parameter is left untouched when
-    ''' nothing is found, which is why the caller clears it for each row. An exception returns
-    ''' False.
+    ''' nothing is found, which is why the caller clears it for each row. An exception is passed
+    ''' on to the caller.
     ''' </summary>
     Private Function gf_ValidatedNTFSVarPosting(ByRef sCode As String, ByRef sDesc As String, ByRef sFin_Notes_MVarianceCode As String) As Boolean
         Try
@@ -1070,13 +1070,13 @@ Public Class clsAutomationNTFSVarPost
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSVarPosting = False
+            Throw
         End Try
     End Function
 
     ''' <summary>
     ''' Returns True when the code exists in the group with a different description. An
-    ''' exception returns False.
+    ''' exception is passed on to the caller.
     ''' </summary>
     Private Function gf_ValidatedNTFSVarPostingDuplicated(ByRef sCode As String, ByRef sDesc As String) As Boolean
         Try
@@ -1104,13 +1104,13 @@ Public Class clsAutomationNTFSVarPost
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSVarPostingDuplicated = False
+            Throw
         End Try
     End Function
 
     ''' <summary>
     ''' Returns True when the description exists in the group under a different code. An
-    ''' exception returns False.
+    ''' exception is passed on to the caller.
     ''' </summary>
     Private Function gf_ValidatedNTFSVarPostingDescDuplicated(ByRef sCode As String, ByRef sDesc As String) As Boolean
         Try
@@ -1138,7 +1138,7 @@ Public Class clsAutomationNTFSVarPost
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSVarPostingDescDuplicated = False
+            Throw
         End Try
     End Function
 

@@ -267,7 +267,11 @@ Public Class clsAutomationOCITranx
             ' of the same file; it also fills the three staging tables. It passes code,
             ' description and type cells to Trim directly, so it relies on the first pass
             ' having rejected blank ones; a DBNull there would fail conversion.
-            gf_ValidatedImportOCITranxExcel(dsOri, ldtError, dtblOtherCategory, dtblOtherSubCategory, dtblOtherSubCategoryDetail, strAddOCITranxWSName)
+            If gf_ValidatedImportOCITranxExcel(dsOri, ldtError, dtblOtherCategory, dtblOtherSubCategory, dtblOtherSubCategoryDetail, strAddOCITranxWSName) = False AndAlso ldtError.Rows.Count = 0 Then
+                ProgressBar.Value = 0
+                gf_ImportOCITranx = False
+                Exit Function
+            End If
             ProgressBar.Increment(28)
             System.Windows.Forms.Application.DoEvents()
             If ldtError.Rows.Count > 0 Then
@@ -893,7 +897,7 @@ Public Class clsAutomationOCITranx
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_ValidatedImportOCITranxExcel = False
         End Try
     End Function
@@ -933,7 +937,7 @@ Public Class clsAutomationOCITranx
             End With
 
         Catch ex As Exception
-            gf_ValidatedOCIMainTranx = False
+            Throw
         End Try
 
     End Function
@@ -970,7 +974,7 @@ Public Class clsAutomationOCITranx
 
 
         Catch ex As Exception
-            gf_ValidatedOCIMainTranxDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1006,7 +1010,7 @@ Public Class clsAutomationOCITranx
 
 
         Catch ex As Exception
-            gf_ValidatedOCIMainTranxDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1101,7 +1105,7 @@ Public Class clsAutomationOCITranx
 
 
         Catch ex As Exception
-            gf_ValidatedOCISubTranx = False
+            Throw
         End Try
     End Function
 
@@ -1137,7 +1141,7 @@ Public Class clsAutomationOCITranx
 
 
         Catch ex As Exception
-            gf_ValidatedOCISubTranxDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1173,7 +1177,7 @@ Public Class clsAutomationOCITranx
 
 
         Catch ex As Exception
-            gf_ValidatedOCISubTranxDescDuplicated = False
+            Throw
         End Try
     End Function
 

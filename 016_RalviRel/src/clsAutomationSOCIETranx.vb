@@ -875,8 +875,8 @@ Public Class clsAutomationSOCIETranx
                 End If
             End With
         Catch ex As Exception
-            ' Any exception reads as no match, and the caller then treats the sub as new.
-            gf_ValidatedSOCIETranxSub = False
+            ' Any exception is passed on to the caller.
+            Throw
         End Try
     End Function
 
@@ -914,7 +914,7 @@ Public Class clsAutomationSOCIETranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedSOCIETranxSubDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -952,7 +952,7 @@ Public Class clsAutomationSOCIETranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedSOCIETranxSubDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -995,7 +995,7 @@ Public Class clsAutomationSOCIETranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedSOCIETranxMain = False
+            Throw
         End Try
     End Function
 
@@ -1032,7 +1032,7 @@ Public Class clsAutomationSOCIETranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedSOCIETranxMainDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1069,7 +1069,7 @@ Public Class clsAutomationSOCIETranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedSOCIETranxMainDescDuplicated = False
+            Throw
         End Try
     End Function
 
