@@ -259,9 +259,9 @@ Public Class Trx_Automation_BudgetCurrencySchedule
 
     Private Sub btnSetDefaultDir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetDefaultDir.Click
         If pclsAutomationCurrencySchedule.gf_Validate(objError, txtDefaultLoc) Then
-            If blnImport Then
-                ' On import the path is a file, so only its folder is saved; on export the path
-                ' already is the folder.
+            If blnImport AndAlso Not System.IO.Directory.Exists(txtDefaultLoc.Text) Then
+                ' On import the path is usually a file, so only its folder is saved; otherwise the
+                ' path already is the folder.
                 Dim file As New System.IO.FileInfo(txtDefaultLoc.Text)
                 clsData.gf_SetDefaultDir(file.DirectoryName, Me.Name, currentAssemblyFullName)
                 sConsoleDefaultDir = file.DirectoryName
