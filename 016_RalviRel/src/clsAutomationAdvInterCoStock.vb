@@ -171,9 +171,9 @@ Partial Public Class clsAutomationAdvInterCoStock
 
 
             Dim iPos As Integer = 0
-            ' IndexOf is case-sensitive and matches anywhere in the path, so "Book.xlsx" is left
+            ' The match ignores case and matches anywhere in the path, so "Book.xlsx" is left
             ' as it is while a path without ".xls" gets the extension added.
-            iPos = objFilePath.IndexOf(".xls")
+            iPos = objFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iPos = -1 Then
                 objFilePath &= ".xls"

@@ -143,7 +143,7 @@ Public Class clsAutomationCFSub
             ' Appends ".xls" only when ".xls" appears nowhere in the path. "C:\data\subcat"
             ' becomes "C:\data\subcat.xls", while "book.xlsx" is left as is because it contains
             ' ".xls".
-            intSlashPosition = vntImportExcelFile.IndexOf(".xls")
+            intSlashPosition = vntImportExcelFile.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If intSlashPosition = -1 Then
                 vntImportExcelFile = vntImportExcelFile & ".xls"

@@ -183,10 +183,10 @@ Public Class clsAutomationCFTranDesc
             gf_BuildDatatable(dtErrorLog, strDataTableTypeError)
             gf_BuildImportDataTable(dtblCFTranDesc, dtblSubCategory)
             Dim iPos As Integer = 0
-            ' The match is case-sensitive and can occur anywhere in the path, so ".xlsx" also
+            ' The match ignores case and can occur anywhere in the path, so ".xlsx" also
             ' counts as found. Only paths without it get ".xls" appended, for example "C:\T\book"
             ' becomes "C:\T\book.xls".
-            iPos = strFilePath.IndexOf(".xls")
+            iPos = strFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iPos = -1 Then
                 strFilePath = strFilePath & ".xls"
             End If
