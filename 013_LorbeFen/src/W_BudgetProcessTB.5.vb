@@ -75,10 +75,12 @@ Partial Public Class W_BudgetProcessTB
             If Not .gf_Validate(ErrorProvider, txtLocation) Then Return
         End With
         Dim fi As New FileInfo(txtLocation.Text)
+        ' A folder, as Load fills the box, is stored as it is.
+        Dim sDir As String = If(Directory.Exists(txtLocation.Text), txtLocation.Text, fi.DirectoryName)
         ' Only the folder is stored, keyed by form name and assembly name. For D:\Budget\tb.xls
         ' that is D:\Budget.
-        clsData.gf_SetDefaultDir(fi.DirectoryName, Me.Name, currentAssemblyFullName)
-        sConsoleDefaultDir = fi.DirectoryName
+        clsData.gf_SetDefaultDir(sDir, Me.Name, currentAssemblyFullName)
+        sConsoleDefaultDir = sDir
         ' Updating the field and the dialog lets the next browse start there without reading the
         ' setting again.
         OpenFileDialog.InitialDirectory = sConsoleDefaultDir

@@ -26,8 +26,10 @@ Partial Public Class W_ProcessAssociateDisposal
         ' The folder of the chosen file is kept under this form's name and the assembly name.
         If pclsWProcessAssociateTB.gf_Validate(Me.ErrorProvider, txtLocation) Then
             Dim aFileInfo As New FileInfo(txtLocation.Text)
-            clsData.gf_SetDefaultDir(aFileInfo.DirectoryName, Me.Name, currentAssemblyFullName)
-            OpenFileDialog.InitialDirectory = aFileInfo.DirectoryName
+            ' A folder, as Load fills the box, is stored as it is.
+            Dim sDir As String = If(Directory.Exists(txtLocation.Text), txtLocation.Text, aFileInfo.DirectoryName)
+            clsData.gf_SetDefaultDir(sDir, Me.Name, currentAssemblyFullName)
+            OpenFileDialog.InitialDirectory = sDir
         End If
     End Sub
 

@@ -328,8 +328,10 @@ Partial Public Class W_ProcessAssociateTB
                                 txtLocation) Then
 
             Dim aFileInfo As New FileInfo(txtLocation.Text)
-            clsData.gf_SetDefaultDir(aFileInfo.DirectoryName, Me.Name, currentAssemblyFullName)
-            Me.sConsoleDefaultDir = aFileInfo.DirectoryName
+            ' A folder, as Load fills the box, is stored as it is.
+            Dim sDir As String = If(Directory.Exists(txtLocation.Text), txtLocation.Text, aFileInfo.DirectoryName)
+            clsData.gf_SetDefaultDir(sDir, Me.Name, currentAssemblyFullName)
+            Me.sConsoleDefaultDir = sDir
             OpenFileDialog.InitialDirectory = Me.sConsoleDefaultDir
         End If
     End Sub

@@ -58,10 +58,12 @@ Partial Public Class W_ProcessTB
         If pclsWProcessTB.gf_Validate(Me.ErrorProvider, Me.txtLocation, blnIsFile) Then
             If Not blnIsFile Then
                 Dim info As System.IO.FileInfo = New System.IO.FileInfo(txtLocation.Text)
+                ' A folder, as Load fills the box, is stored as it is.
+                Dim sDir As String = If(System.IO.Directory.Exists(txtLocation.Text), txtLocation.Text, info.DirectoryName)
                 Dim CurrentName As String = Me.Name
-                clsData.gf_SetDefaultDir(info.DirectoryName, CurrentName, currentAssemblyFullName)
+                clsData.gf_SetDefaultDir(sDir, CurrentName, currentAssemblyFullName)
                 Me.Name = CurrentName
-                sConsoleDefaultDir = info.DirectoryName
+                sConsoleDefaultDir = sDir
             Else
                 Dim CurrentName As String = Me.Name
                 Dim tempLocation As String = txtLocation.Text
