@@ -115,10 +115,9 @@ Partial Public Class clsAutomationCFTemplate
 
             gf_BuildImportDataTable(dtblCFTemplateMain, dtblMovement, dtblTransfer, dtblNonCash, dtblNCIAcq, dtblWorkCapital)
 
-            ' IndexOf is case-sensitive and matches anywhere in the path. For example,
+            ' The search ignores case and matches anywhere in the path. For example,
             ' "C:\data\template" becomes "C:\data\template.xls", while "template.xlsx" and
-            ' "template.XLS" match differently: the first is left alone and the second gets ".xls"
-            ' appended.
+            ' "template.XLS" are left alone.
             iPos = sFileName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iPos = -1 Then

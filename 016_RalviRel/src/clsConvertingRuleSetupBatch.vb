@@ -1159,7 +1159,7 @@ Public Class clsConvertingRuleSetupBatch
 
                         ' IndexOf(".xls") also matches ".xlsx", so either extension is kept and a
                         ' bare name gets ".xls".
-                        If sFileName.IndexOf(".xls") = -1 Then
+                        If sFileName.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase) = -1 Then
                             sFileName = sFileName & ".xls"
                         End If
 
