@@ -26,4 +26,22 @@ Public Class ScreenTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CurrencyScheduleSetDefaultInImportModeKeepsAFolderAsItIs()
+        Dim sFolder As String = IO.Path.GetTempPath().TrimEnd(IO.Path.DirectorySeparatorChar)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+
+        For Each screenType As Type In {GetType(Trx_Automation_CurrencySchedule), GetType(Trx_Automation_BudgetCurrencySchedule)}
+            Using box As Form = CType(Activator.CreateInstance(screenType), Form)
+                ' Import mode, with the location box holding the default folder as Load fills it.
+                screenType.GetField("blnImport", flags).SetValue(box, True)
+                box.Controls.Find("txtDefaultLoc", True)(0).Text = sFolder
+
+                screenType.GetMethod("btnSetDefaultDir_Click", flags).Invoke(box, New Object() {box, EventArgs.Empty})
+
+                Assert.Equal(sFolder, CStr(screenType.GetField("sConsoleDefaultDir", flags).GetValue(box)))
+            End Using
+        Next
+    End Sub
+
 End Class
