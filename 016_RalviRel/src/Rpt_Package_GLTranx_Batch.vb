@@ -297,7 +297,7 @@ Public Class Rpt_Package_GLTranx_Batch
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
@@ -322,7 +322,7 @@ Public Class Rpt_Package_GLTranx_Batch
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
