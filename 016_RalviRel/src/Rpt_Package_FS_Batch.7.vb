@@ -213,7 +213,7 @@ Partial Public Class Rpt_Package_FS_Batch
 
                     lngMessage = CType(clsData.gf_NavigateRecord(mblnDirty), MsgBoxResult)
                     If lngMessage = MsgBoxResult.Yes Then       'Case : Yes
-                        If pclsRptPackageCommon.gf_ValidateUserSecurities(True, "RptPackageNTFS") = True Then
+                        If pclsRptPackageCommon.gf_ValidateUserSecurities(True, "RptPackageFS") = True Then
                             If pclsRptPackageFSBatch.gf_Validate(objError, Me, "Save") = True Then
                                 If pclsRptPackageFSBatch.gf_SaveRecord(Me) = True Then
                                     cboBatch.Text = sTempName

@@ -119,7 +119,7 @@ Public Class Rpt_Package_NTFS_Batch
 
     Private Sub tlbBsForm_Process_Click() Handles tlbBsForm.ToolBarbtnProcess_Click
         ' Processing is blocked unless the user has batch process rights.
-        If pclsRptPackageCommon.gf_ValidateBatchProcessUserSecurities("RptPackageGLTranx") = False Then
+        If pclsRptPackageCommon.gf_ValidateBatchProcessUserSecurities("RptPackageNTFS") = False Then
             Exit Sub
         End If
 
@@ -329,6 +329,7 @@ Public Class Rpt_Package_NTFS_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
         End Try
