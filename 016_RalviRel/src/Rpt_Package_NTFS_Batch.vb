@@ -813,7 +813,7 @@ Public Class Rpt_Package_NTFS_Batch
             If cboGroup.Text.Trim = "" And cboEntity.Text.Trim = "" Then
                 cboEntity.Enabled = True
                 cboGroup.Enabled = True
-            ElseIf cboGroup.Text <> "" Then
+            ElseIf cboGroup.Text.Trim <> "" Then
                 cboGroup.Enabled = True
                 cboEntity.Enabled = False
             Else
@@ -842,7 +842,7 @@ Public Class Rpt_Package_NTFS_Batch
             If cboGroup.Text.Trim = "" And cboEntity.Text.Trim = "" Then
                 cboEntity.Enabled = True
                 cboGroup.Enabled = True
-            ElseIf cboGroup.Text <> "" Then
+            ElseIf cboGroup.Text.Trim <> "" Then
                 cboGroup.Enabled = True
                 cboEntity.Enabled = False
             Else
