@@ -351,6 +351,7 @@ Public Class Rpt_Package_NTFS_Batch
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
 
