@@ -2285,6 +2285,7 @@ Public Class clsAutomationRJESetup
             objExcel.DisplayAlerts = False
             'Dispose objects
             clsExtended.gf_KillExcelProcess(objExcel, objWB)
+            Throw
         End Try
     End Function
 
