@@ -1769,6 +1769,7 @@ Public Class clsAutomationXBRLCat
         Catch ex As Exception
             lXLApp.DisplayAlerts = False
             gf_KillExcelProcess(lXLApp, lXLWorkbook)
+            Throw
         End Try
 
     End Function

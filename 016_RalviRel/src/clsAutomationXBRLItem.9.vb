@@ -14,7 +14,7 @@ Partial Public Class clsAutomationXBRLItem
 #Region "Function"
     ''' <summary>
     ''' Renames and formats the eleven sheets of strExportPath\strFileName.xls. It returns True
-    ''' after saving, and False if any step throws. Excel is closed on both paths.
+    ''' after saving; an error closes Excel and is passed on to the caller.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, ByRef strFileName As String) As Boolean
         Dim xls As New Microsoft.Office.Interop.Excel.Application
@@ -198,7 +198,7 @@ Partial Public Class clsAutomationXBRLItem
             ' This path does not save, so edits made before the failure are not written.
             xls.DisplayAlerts = False
             gf_KillExcelProcess(xls, xlw)
-            Return False
+            Throw
         End Try
     End Function
 

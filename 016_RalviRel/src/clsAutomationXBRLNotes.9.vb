@@ -256,7 +256,7 @@ Partial Public Class clsAutomationXBRLNotes
             xlsApp.DisplayAlerts = False
 
             gf_KillExcelProcess(xlsApp, xlsBooks)
-
+            Throw
         End Try
 
     End Function

@@ -1868,6 +1868,7 @@ Public Class clsAutomationXBRLOCI
             ' running.
             app.DisplayAlerts = False
             FMergeBusiness.clsExtended.gf_KillExcelProcess(app, wkb)
+            Throw
         End Try
     End Function
 #End Region

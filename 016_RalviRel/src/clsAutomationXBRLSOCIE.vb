@@ -1006,7 +1006,7 @@ Public Class clsAutomationXBRLSOCIE
         Catch ex As Exception
             app.DisplayAlerts = False
             gf_KillExcelProcess(app, wkb)
-            gf_ChangeWorksheetName = False
+            Throw
         End Try
     End Function
 #End Region
