@@ -315,15 +315,15 @@ Partial Public Class clsAutomationXBRLNotes
             Windows.Forms.Application.DoEvents()
 
             dtblImportError.Rows.Clear()
-            gf_ValidatedImportXBRLNotesLinkageExcel(lstrImportCodeXBRLLinkageSetCode, dsMain, dtblImportError, dtblMain, dtblMainCaptionElement, dtblMainCaption, strAddXBRLTaxonomyNotesLinkageWSName)
+            Dim blnValidated As Boolean = gf_ValidatedImportXBRLNotesLinkageExcel(lstrImportCodeXBRLLinkageSetCode, dsMain, dtblImportError, dtblMain, dtblMainCaptionElement, dtblMainCaption, strAddXBRLTaxonomyNotesLinkageWSName)
             ProgressBar.Increment(10)
             Windows.Forms.Application.DoEvents()
 
-            gf_ValidatedImportXBRLExceptionColExcel(lstrImportCodeXBRLLinkageSetCode, "6,7", dsCaption, True, dtblImportError, dtblMain, dtblMainCaption, dtblXBRLLinkageMain, strAddXBRLTaxonomyNotesLinkageWSName, strAddXBRLExceptionCatWSName)
+            blnValidated = gf_ValidatedImportXBRLExceptionColExcel(lstrImportCodeXBRLLinkageSetCode, "6,7", dsCaption, True, dtblImportError, dtblMain, dtblMainCaption, dtblXBRLLinkageMain, strAddXBRLTaxonomyNotesLinkageWSName, strAddXBRLExceptionCatWSName) And blnValidated
             ProgressBar.Increment(10)
             Windows.Forms.Application.DoEvents()
 
-            pclsAutomationXBRLCOA.gf_ValidatedImportXBRLExceptionRowExcel(lstrImportCodeXBRLLinkageSetCode, "6,7", dsCaptionElement, dtblImportError, dtblMain, dtblXBRLLinkageSubCat, strAddXBRLTaxonomyNotesLinkageWSName, strAddXBRLExceptionElementWSName)
+            blnValidated = pclsAutomationXBRLCOA.gf_ValidatedImportXBRLExceptionRowExcel(lstrImportCodeXBRLLinkageSetCode, "6,7", dsCaptionElement, dtblImportError, dtblMain, dtblXBRLLinkageSubCat, strAddXBRLTaxonomyNotesLinkageWSName, strAddXBRLExceptionElementWSName) And blnValidated
             ProgressBar.Increment(8)
             Windows.Forms.Application.DoEvents()
 
@@ -332,6 +332,13 @@ Partial Public Class clsAutomationXBRLNotes
             If dtblImportError.Rows.Count > 0 Then
                 pclsAutomationEntReference.gf_ExportErrorWorkSheet(txtFilePath, dtblImportError, strErrorWsNme, strAddXBRLTaxonomyNotesLinkageWSName)
                 gclsError.gf_ErrorHandler("Import failed. Please refer to """ & strErrorWsNme & """ worksheet for more information", , , True)
+                ProgressBar.Value = 0
+                lblnOutput = False
+                Exit Try
+            End If
+
+            If Not blnValidated Then
+                gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
                 lblnOutput = False
                 Exit Try

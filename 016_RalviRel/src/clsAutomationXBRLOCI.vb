@@ -262,14 +262,14 @@ Public Class clsAutomationXBRLOCI
             tblErrLog.Rows.Clear()
             ' The OCI sheet must be validated before the exception sheet, because the exception
             ' check receives dtXBRLLinkageOCIMain as filled here.
-            Call gf_ValidatedImportXBRLOCILinkageExcel(sFin_XBRL_Set_Code, dtsAddXBRLTaxonomyOCILinkageExcel, tblErrLog, dtXBRLLinkageOCIMain, dtXBRLLinkageOCI, strAddXBRLTaxonomyOCILinkageWSName)
+            Dim blnValidated As Boolean = gf_ValidatedImportXBRLOCILinkageExcel(sFin_XBRL_Set_Code, dtsAddXBRLTaxonomyOCILinkageExcel, tblErrLog, dtXBRLLinkageOCIMain, dtXBRLLinkageOCI, strAddXBRLTaxonomyOCILinkageWSName)
 
             ProgressBar.Increment(15)
             Application.DoEvents()
 
             ' This "3" is the same value passed to gf_ValidatedObreRixSource and matched by
             ' ParameterID IN (3) in the export query; keep them equal.
-            Call pclsAutomationXBRLCOA.gf_ValidatedImportXBRLExceptionRowExcel(sFin_XBRL_Set_Code, "3", dtsAddXBRLExceptionElementExcel, tblErrLog, dtXBRLLinkageOCIMain, dtXBRLLinkageExceptionRow, strAddXBRLTaxonomyOCILinkageWSName, strAddXBRLExceptionElementWSName)
+            blnValidated = pclsAutomationXBRLCOA.gf_ValidatedImportXBRLExceptionRowExcel(sFin_XBRL_Set_Code, "3", dtsAddXBRLExceptionElementExcel, tblErrLog, dtXBRLLinkageOCIMain, dtXBRLLinkageExceptionRow, strAddXBRLTaxonomyOCILinkageWSName, strAddXBRLExceptionElementWSName) And blnValidated
 
             ProgressBar.Increment(13)
             Application.DoEvents()
@@ -277,6 +277,13 @@ Public Class clsAutomationXBRLOCI
             If tblErrLog.Rows.Count > 0 Then
                 pclsAutomationEntReference.gf_ExportErrorWorkSheet(sOriPath, tblErrLog, strErrorWsNme, strAddXBRLTaxonomyOCILinkageWSName)
                 GlobalModule.gclsError.gf_ErrorHandler("Import failed. Please refer to """ & strErrorWsNme & """ worksheet for more information", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                ProgressBar.Value = 0
+                gf_ImportXBRLLinkageOCI = False
+                Exit Function
+            End If
+
+            If Not blnValidated Then
+                GlobalModule.gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
                 gf_ImportXBRLLinkageOCI = False
                 Exit Function

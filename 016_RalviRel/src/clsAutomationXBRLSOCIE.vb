@@ -206,9 +206,9 @@ Public Class clsAutomationXBRLSOCIE
 
             ' The linkage sheet is checked first: the exception checks look up its accepted rows.
             tblErrLog.Rows.Clear()
-            Call gf_ValidatedImportXBRLSOCIELinkageExcel(sFin_XBRL_Set_Code, dtsLinkExcel, tblErrLog, dtLinkageMain, dtLinkageExtra, dtLinkageSOCIE, strAddXBRLTaxonomySOCIELinkageWSName)
-            Call pclsAutomationXBRLNotes.gf_ValidatedImportXBRLExceptionColExcel(sFin_XBRL_Set_Code, strObreRixSource, dtsCatExcel, False, tblErrLog, dtLinkageMain, dtLinkageExtra, dtExceptionCol, strAddXBRLTaxonomySOCIELinkageWSName, strAddXBRLExceptionCatWSName)
-            Call pclsAutomationXBRLCOA.gf_ValidatedImportXBRLExceptionRowExcel(sFin_XBRL_Set_Code, strObreRixSource, dtsElemExcel, tblErrLog, dtLinkageMain, dtExceptionRow, strAddXBRLTaxonomySOCIELinkageWSName, strAddXBRLExceptionElementWSName)
+            Dim blnValidated As Boolean = gf_ValidatedImportXBRLSOCIELinkageExcel(sFin_XBRL_Set_Code, dtsLinkExcel, tblErrLog, dtLinkageMain, dtLinkageExtra, dtLinkageSOCIE, strAddXBRLTaxonomySOCIELinkageWSName)
+            blnValidated = pclsAutomationXBRLNotes.gf_ValidatedImportXBRLExceptionColExcel(sFin_XBRL_Set_Code, strObreRixSource, dtsCatExcel, False, tblErrLog, dtLinkageMain, dtLinkageExtra, dtExceptionCol, strAddXBRLTaxonomySOCIELinkageWSName, strAddXBRLExceptionCatWSName) And blnValidated
+            blnValidated = pclsAutomationXBRLCOA.gf_ValidatedImportXBRLExceptionRowExcel(sFin_XBRL_Set_Code, strObreRixSource, dtsElemExcel, tblErrLog, dtLinkageMain, dtExceptionRow, strAddXBRLTaxonomySOCIELinkageWSName, strAddXBRLExceptionElementWSName) And blnValidated
 
             ProgressBar.Increment(35)
             Application.DoEvents()
@@ -216,6 +216,12 @@ Public Class clsAutomationXBRLSOCIE
             If tblErrLog.Rows.Count > 0 Then
                 pclsAutomationEntReference.gf_ExportErrorWorkSheet(sOriPath, tblErrLog, strErrorWsNme, strAddXBRLTaxonomySOCIELinkageWSName)
                 GlobalModule.gclsError.gf_ErrorHandler("Import failed. Please refer to """ & strErrorWsNme & """ worksheet for more information", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                ProgressBar.Value = 0
+                Return False
+            End If
+
+            If Not blnValidated Then
+                GlobalModule.gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
                 Return False
             End If
