@@ -1410,6 +1410,7 @@ Public Class clsAutomationNTFSTranxCNV
         Catch ex As Exception
             objApp.DisplayAlerts = False
             gclsExtended.gf_KillExcelProcess(objApp, objWb)
+            Throw
         End Try
     End Function
 #End Region

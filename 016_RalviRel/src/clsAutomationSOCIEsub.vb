@@ -1915,6 +1915,7 @@ Public Class clsAutomationSOCIESub
             ' The error path also turns off alerts so ending the process cannot stop on a save
             ' prompt.
             clsExtended.gf_KillExcelProcess(lExcelApp, lExcelWorkBook)
+            Throw
         End Try
 
 

@@ -1212,6 +1212,7 @@ Public Class clsAutomationSOPLInvtAdj
         Catch ex As Exception
             xlsapp.DisplayAlerts = False
             gf_KillExcelProcess(xlsapp, xlsWbk)
+            Throw
         End Try
     End Function
 

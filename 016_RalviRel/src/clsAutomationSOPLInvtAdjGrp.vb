@@ -1617,6 +1617,7 @@ Public Class clsAutomationSOPLInvtAdjGrp
 
             'To clean up or garbage collecter
             Call gf_KillExcelProcess(objApp, objBook)
+            Throw
         End Try
     End Function
 

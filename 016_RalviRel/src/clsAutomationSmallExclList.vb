@@ -2363,6 +2363,7 @@ Public Class clsAutomationSmallExclList
         Catch ex As Exception
             xlApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(xlApp, xlWb)
+            Throw
         End Try
     End Function
 #End Region

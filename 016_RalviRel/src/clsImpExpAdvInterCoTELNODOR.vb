@@ -2191,7 +2191,7 @@ Public Class clsImpExpAdvInterCoTELNODOR
     ''' <summary>
     ''' Reopens the file just written and expects sheets named "Sheet1" and "Sheet2". Sheet1 becomes
     ''' the transaction sheet the import looks for, and Sheet2 becomes the setup listing with a
-    ''' title. Any error closes Excel and returns the default False without a message.
+    ''' title. Any error closes Excel and is passed on to the caller.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, ByRef strFileName As String, ByRef blnIsAssociate As Boolean) As Boolean
         Dim lEXCEL As New Microsoft.Office.Interop.Excel.Application
@@ -2264,6 +2264,7 @@ Public Class clsImpExpAdvInterCoTELNODOR
             ' prompt.
             lEXCEL.DisplayAlerts = False
             gf_KillExcelProcess(lEXCEL, lWorkbook)
+            Throw
         End Try
 
     End Function

@@ -248,6 +248,7 @@ Partial Public Class clsImportJournalTool
         Catch ex As Exception
             objExcel.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(objExcel, objWB)
+            Throw
 
         End Try
 
