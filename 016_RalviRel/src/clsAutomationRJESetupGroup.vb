@@ -1391,8 +1391,10 @@ Public Class clsAutomationRJESetupGroup
                     'RJE Setup Code
                     prmFinSetupCode.Value = Trim(FMergeBusiness.clsExtended.IsDBStrNull(rowExistMain(iRowIndex)("Fin_RJE_Setup_Code")))
 
-                    FMergeBusiness.clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sSQL, New SqlParameter() _
-                                                                           {prmFinGroupCode, prmFinSetupCode})
+                    If FMergeBusiness.clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sSQL, New SqlParameter() _
+                                                                           {prmFinGroupCode, prmFinSetupCode}) = 0 Then
+                        Return False
+                    End If
                 Next
             End If
 
