@@ -325,6 +325,7 @@ Public Class clsAutomationXBRLOCI
             If FMergeBusiness.clsExtended.gf_AuditTrialInsert(sFormName, sOriPath, "", "", "", "", "", "", "", "", "", "", "", "", "Import", True, "") = False Then
                 GlobalModule.gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
+                FMergeBusiness.clsConnection.gf_RollbackTrans()
                 gf_ImportXBRLLinkageOCI = False
                 Exit Function
             End If

@@ -516,6 +516,7 @@ Public Class clsTrxCOAExtendBatch
 
             'Save Subcategory code first.
             If clsExtended.gf_AuditTrialInsert(sFormName, sGroupCode, sGroupName, "", cboL4AccountCode.Text("COA_Code"), cboL4AccountCode.Text, "", "", "", "", "", "", "", "", "Process", True, "") = False Then
+                clsConnection.gf_RollbackTrans()
                 Return False
             End If
 
