@@ -69,4 +69,22 @@ Public Class ImportRulesTests
         Assert.Contains(dt.Rows.Cast(Of DataRow), Function(r) CStr(r("ColumnIndex")) = "B")
     End Sub
 
+    <Fact>
+    Public Sub RJEGroupDescriptionWithLeadingSpaceIsRejected()
+        Dim dt As DataTable = NewErrorLog("OriWorksheet")
+        Dim ds As New DataSet
+        With ds.Tables.Add()
+            .Columns.Add("RJEGroupCode")
+            .Columns.Add("RJEGroupDesc")
+            .Rows.Add("G1", " Group One")
+        End With
+        Dim mi As Reflection.MethodInfo = GetType(clsAutomationRJESetupGroup).GetMethod("pf_ImportRJEGroupExcelValidation", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+
+        Dim blnValid As Boolean = CBool(mi.Invoke(New clsAutomationRJESetupGroup, New Object() {ds, dt, "RJE_Grouping"}))
+
+        Assert.False(blnValid)
+        Assert.Equal("B", dt.Rows(0)("ColumnIndex"))
+        Assert.StartsWith("RJE Setup Grouping Description contains ""space"" in front", CStr(dt.Rows(0)("ErrorMsg")))
+    End Sub
+
 End Class
