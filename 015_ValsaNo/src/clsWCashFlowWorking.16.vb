@@ -30,7 +30,8 @@ Partial Public Class clsWCashFlowWorking
     ''' <summary>
     ''' Reads one working record by code within the current GroupId and copies the first row into
     ''' the ByRef arguments. If no table or no row comes back, the arguments keep the values the
-    ''' caller passed in. In gf_DeleteRecord those are empty strings.
+    ''' caller passed in. In gf_DeleteRecord those are empty strings. An error is passed on to the
+    ''' caller, which then rolls its transaction back.
     ''' </summary>
     Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, _
                                           ByRef sFinPeriodCode As String, _
@@ -93,8 +94,9 @@ Partial Public Class clsWCashFlowWorking
                     End With
                 End If
             End With
+            Return True
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
