@@ -219,6 +219,7 @@ Partial Public Class clsTrxSOCIEEntry
             ' An empty result leaves the caller's amount sign unchanged unless the selected
             ' subcategory code is also empty.
             pf_RetrieveSOCIESubCategoryCode = ""
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Function
 
