@@ -2,7 +2,8 @@ Imports System.Reflection
 
 ''' <summary>
 ''' The cash-flow working wizard keeps its selection page open, and says why, until a period is
-''' chosen; its reconciliation variance follows the forex total.
+''' chosen; its reconciliation variance follows the forex total; an entity movement line needs an
+''' equity rate only under an equity sub-category.
 ''' </summary>
 Public Class CashFlowWorkingWizardTests
 
@@ -31,6 +32,25 @@ Public Class CashFlowWorkingWizardTests
             Assert.Equal("0", box("txtVariance").Text)
             box("txtAdjustedForexManual").Text = "10"
             Assert.Equal("10", box("txtVariance").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EntityMovementNeedsNoEquityRateOutsideAnEquitySubCategory()
+        Using frm As New ValsaNo.W_CashFlow_Working
+            Dim box = Function(sName As String) frm.Controls.Find(sName, True)(0)
+            Dim dg As DrateTix.FMerge_DataGridViewEntry = box("dgCFMv2Top")
+            Dim ep As ErrorProvider = frm.GetType().GetProperty("ErrorProvider", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)
+            dg.Rows.Add()
+            With dg.Rows(0)
+                .Cells("Entity").Tag = "1"
+                .Cells("Header").Tag = "2"
+                .Cells("TransDesc").Tag = "3"
+                .Cells("Amount").Value = "1,000"
+                .Cells("Rate").Value = "3.2"
+            End With
+            Assert.True(New ValsaNo.clsWCashFlowWorking().gf_MovementValidateRecord(ep, False, dg, box("cboGroup"), box("cboPeriod"), True, box("cboSubCategory")))
+            Assert.Equal("", dg.Rows(0).Cells("EquityRate").ErrorText)
         End Using
     End Sub
 
