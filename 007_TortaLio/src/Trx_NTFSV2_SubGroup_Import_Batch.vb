@@ -589,10 +589,8 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
                 If OpenFileDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                     Me.dgvDetails.Select()
                     ' Only the file name is stored; the folder comes from txtImportLocation when
-                    ' the import runs. Cancelling the dialog clears the cell.
+                    ' the import runs. Cancelling the dialog keeps the cell.
                     Me.dgvDetails.CurrentCell.Value = System.IO.Path.GetFileName(OpenFileDialog.FileName)
-                Else
-                    Me.dgvDetails.CurrentCell.Value = ""
                 End If
             End If
         End With

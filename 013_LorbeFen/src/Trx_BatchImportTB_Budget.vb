@@ -497,7 +497,7 @@ Public Class Trx_BatchImportTB_Budget
         Dim intFlag As Integer
         Select Case e.ColumnIndex
             ' Entering column index 2 or 10 opens a file picker. Only the file name, without its
-            ' folder, is stored in the cell, and cancelling clears the cell.
+            ' folder, is stored in the cell, and cancelling keeps the cell as it was.
             Case 2, 10
                 intFlag = 1
 
@@ -521,8 +521,6 @@ Public Class Trx_BatchImportTB_Budget
             If OpenFileDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 dgvDetails.Select()
                 dgvDetails.CurrentCell.Value = Path.GetFileName(OpenFileDialog.FileName)
-            Else
-                dgvDetails.CurrentCell.Value = ""
             End If
         End If
 

@@ -452,7 +452,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
         With dgvDetails
             ' The file picker opens only in Import mode, after Load has finished, and once a
             ' folder is set. Only the file name is stored, so the folder always comes from
-            ' txtImportLocation. Cancelling clears the cell.
+            ' txtImportLocation. Cancelling keeps the cell.
             If .Columns.Item(e.ColumnIndex).Name = "FileName" Then
                 If rdnImport.Checked Then
                     If Not blnDirty Then Exit Sub
@@ -467,8 +467,6 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                     If OpenFileDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                         .Select()
                         .CurrentCell.Value = System.IO.Path.GetFileName(OpenFileDialog.FileName)
-                    Else
-                        .CurrentCell.Value = ""
                     End If
                 End If
             End If

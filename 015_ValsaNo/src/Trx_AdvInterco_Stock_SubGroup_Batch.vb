@@ -460,9 +460,6 @@ Public Class Trx_AdvInterco_Stock_SubGroup_Batch
                     ' Only the file name is stored, so the path depends on the default folder at
                     ' import time.
                     Me.dgvDetails.CurrentCell.Value = System.IO.Path.GetFileName(OpenFileDialog.FileName)
-                Else
-                    ' Cancelling the dialog clears the cell.
-                    Me.dgvDetails.CurrentCell.Value = ""
                 End If
             End If
 

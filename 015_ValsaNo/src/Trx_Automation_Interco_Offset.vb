@@ -509,9 +509,6 @@ Public Class Trx_Automation_Interco_Offset
                                 ' Only the file name is kept. The folder comes from
                                 ' txtImportLocation.Text, which is passed separately at import.
                                 dgvDetails.CurrentCell.Value = System.IO.Path.GetFileName(.FileName)
-                            Else
-                                ' Cancelling the dialog clears the row's file name.
-                                dgvDetails.CurrentCell.Value = ""
                             End If
                         End With
                 End Select

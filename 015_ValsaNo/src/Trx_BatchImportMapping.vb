@@ -505,7 +505,7 @@ Public Class Trx_BatchImportMapping
     End Sub
     ''' <summary>
     ''' Only the file name is stored, not its folder, so the file is read against the import
-    ''' location. Cancel clears a name that was already there.
+    ''' location. Cancel keeps a name that was already there.
     ''' </summary>
     Private Sub dgvDetails_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetails.CellEnter
         With dgvDetails
@@ -528,8 +528,6 @@ Public Class Trx_BatchImportMapping
                 If OpenFileDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                     .Select()
                     .CurrentCell.Value = System.IO.Path.GetFileName(OpenFileDialog.FileName)
-                Else
-                    .CurrentCell.Value = ""
                 End If
             End If
         End With

@@ -325,9 +325,6 @@ Public Class Trx_BatchImportTB
                     ' Only the file name is stored in the cell. The folder picked in the dialog is
                     ' not kept in the row.
                     dgvDetails.CurrentCell.Value = System.IO.Path.GetFileName(OpenFileDialog.FileName)
-                Else
-                    ' Cancelling the dialog blanks the cell, even if it already held a file name.
-                    dgvDetails.CurrentCell.Value = ""
                 End If
             End If
         End With

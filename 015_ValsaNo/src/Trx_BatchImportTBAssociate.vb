@@ -485,12 +485,10 @@ Public Class Trx_BatchImportTBAssociate
             End If
 
             ' Only the file name is stored. The folder always comes from txtImportLocation.
-            ' Cancelling clears the cell.
+            ' Cancelling keeps the cell.
             If OpenFileDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 dgvDetails.[Select]()
                 dgvDetails.CurrentCell.Value = IO.Path.GetFileName(OpenFileDialog.FileName)
-            Else
-                dgvDetails.CurrentCell.Value = ""
             End If
         End If
     End Sub

@@ -530,10 +530,8 @@ Public Class Trx_Compare_COA_Batch
                     If OpenFileDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                         dgvDetails.Select()
                         ' Only the file name is stored, and the folder comes from
-                        ' txtImportLocation. Cancel clears the cell.
+                        ' txtImportLocation. Cancel keeps the cell.
                         dgvDetails.CurrentCell.Value = System.IO.Path.GetFileName(OpenFileDialog.FileName)
-                    Else
-                        dgvDetails.CurrentCell.Value = ""
                     End If
 
                 End If

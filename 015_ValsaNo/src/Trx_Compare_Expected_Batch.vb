@@ -603,9 +603,6 @@ Public Class Trx_Compare_Expected_Batch
                         ' Only the file name is stored. A file picked from another folder keeps
                         ' its name, but the folder used is always txtImportLocation.
                         dgvDetails.CurrentCell.Value = System.IO.Path.GetFileName(OpenFileDialog.FileName)
-                    Else
-                        ' Cancelling the dialog clears the cell.
-                        dgvDetails.CurrentCell.Value = ""
                     End If
                 End If
             End With

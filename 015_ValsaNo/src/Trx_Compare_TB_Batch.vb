@@ -519,11 +519,8 @@ Public Class Trx_Compare_TB_Batch
                     If OpenFileDialog.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
                         dgvDetails.Select()
                         ' Only the file name is stored; Process passes txtImportLocation.Text
-                        ' separately as the folder. Cancelling the dialog empties the cell.
+                        ' separately as the folder. Cancelling the dialog keeps the cell.
                         dgvDetails.CurrentCell.Value = System.IO.Path.GetFileName(OpenFileDialog.FileName)
-                    Else
-                        'Don't get file name 
-                        dgvDetails.CurrentCell.Value = ""
                     End If
                 End If
             End With

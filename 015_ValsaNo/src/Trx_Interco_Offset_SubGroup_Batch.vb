@@ -470,7 +470,7 @@ Public Class Trx_Interco_Offset_SubGroup_Batch
     Private Sub dgvDetails_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetails.CellEnter
         With dgvDetails
             ' Entering a FileName cell opens the file picker at once, and only when a location is
-            ' set. Cancelling clears the cell.
+            ' set. Cancelling keeps the cell.
             If .Columns(e.ColumnIndex).Name = "FileName" Then
                 If Not blnDirty Then Exit Sub
                 If txtImportLocation.Text = "" Then Exit Sub
@@ -489,8 +489,6 @@ Public Class Trx_Interco_Offset_SubGroup_Batch
                         ' Only the bare file name is stored; the folder comes from
                         ' txtImportLocation, which the import receives alongside the grid.
                         .CurrentCell.Value = System.IO.Path.GetFileName(OpenFileDialog.FileName)
-                    Case Else
-                        .CurrentCell.Value = ""
                 End Select
             End If
         End With
