@@ -15,7 +15,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
     ''' <summary>
     ''' Fills the FileName cell of entity grid rows with a matching workbook from the chosen folder.
     ''' A file matches when the entity's short name appears in the file name as a whole
-    ''' space-separated word. Any error is swallowed, so the user may see no message at all.
+    ''' space-separated word.
     ''' </summary>
     Public Sub gf_AISelect(ByRef ErrorProvider As ErrorProvider, _
                          ByRef txtImportLocation As DrateTix.FMerge_TextBox, _
@@ -233,6 +233,7 @@ Partial Public Class clsW_BatchNTFS_Tranx
 
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 

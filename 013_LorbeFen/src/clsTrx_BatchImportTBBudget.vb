@@ -1401,7 +1401,7 @@ Public Class clsTrx_BatchImportTBBudget
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub

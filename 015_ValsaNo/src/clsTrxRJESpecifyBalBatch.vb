@@ -2223,7 +2223,7 @@ Public Class clsTrxRJESpecifyBalBatch
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 #End Region

@@ -799,7 +799,7 @@ Public Class clsTrx_BatchImportMapping
     End Function
     ''' <summary>
     ''' Auto-matches workbooks in the import folder to entities by short description. It exits
-    ''' silently if the folder check fails, if the group has no entities, or on any exception.
+    ''' silently if the folder check fails or if the group has no entities.
     ''' </summary>
     Public Sub gf_AISelect(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtImportLocation As DrateTix.FMerge_TextBox, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef ChkAll As CheckBox)
         Try
@@ -984,7 +984,7 @@ Public Class clsTrx_BatchImportMapping
                 ChkAll.Checked = False
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Sub
