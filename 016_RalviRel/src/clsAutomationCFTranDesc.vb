@@ -967,7 +967,7 @@ Public Class clsAutomationCFTranDesc
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_ValidatedImportCFExcel = False
         End Try
     End Function
@@ -1203,13 +1203,14 @@ Public Class clsAutomationCFTranDesc
 
         Catch ex As Exception
             gf_ValidatedCF = False
+            Throw
         End Try
     End Function
 
 
     ''' <summary>
     ''' Returns True when the group already has this code with a different description. A query
-    ''' failure also returns False.
+    ''' failure is passed on to the caller.
     ''' </summary>
     Public Function gf_ValidatedCFDuplicate(ByRef sCode As String, ByRef sDesc As String, ByRef sOtherGroupFileCode As String) As Boolean
         'same code with differnt description
@@ -1247,6 +1248,7 @@ Public Class clsAutomationCFTranDesc
 
         Catch ex As Exception
             gf_ValidatedCFDuplicate = False
+            Throw
         End Try
     End Function
 
@@ -1288,6 +1290,7 @@ Public Class clsAutomationCFTranDesc
 
         Catch ex As Exception
             gf_ValidatedCFTransDescDuplicate = False
+            Throw
         End Try
     End Function
 

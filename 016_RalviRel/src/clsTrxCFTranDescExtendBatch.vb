@@ -791,7 +791,7 @@ Public Class clsTrxCFTranDescExtendBatch
                 End If
             End With
         Catch ex As Exception
-            Call gclsError.gf_ErrorHandler(ex, False)
+            Call gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
     End Function
