@@ -478,27 +478,27 @@ Partial Public Class clsAutomationDEETemptSetup
             dtErrList.Rows.Clear()
 
             ' Validate the data from Excel and insert the valid data into data table
-            gf_ValidatedImportDEETemptSetupExcel(dsDEETemptSetupExcel, dtErrList, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtDEETemptSetupSub1, dtDEETemptSetupSub2)
+            Dim blnSecondPass As Boolean = gf_ValidatedImportDEETemptSetupExcel(dsDEETemptSetupExcel, dtErrList, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtDEETemptSetupSub1, dtDEETemptSetupSub2)
             ProgressBar.Increment(6)
             Application.DoEvents()
             ' Each child sheet receives dtImportDEETemptSetupMain, which is filled only by the
             ' main sheet call above. The main sheet must therefore stay first in this sequence.
-            gf_ValidatedImportDEEBudgetExcel(dsDEEBudgetExcel, dtErrList, strDEnEBudgetSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEEBudgetMain)
+            blnSecondPass = gf_ValidatedImportDEEBudgetExcel(dsDEEBudgetExcel, dtErrList, strDEnEBudgetSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEEBudgetMain) And blnSecondPass
             ProgressBar.Increment(6)
             Application.DoEvents()
-            gf_ValidatedImportDEESegmentExcel(dsDEESegmentExcel, dtErrList, strDEnESegmentSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEESegmentMain, dtDEESegmentSub1, dtDEESegmentSub2, dtDEESegmentSub3)
+            blnSecondPass = gf_ValidatedImportDEESegmentExcel(dsDEESegmentExcel, dtErrList, strDEnESegmentSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEESegmentMain, dtDEESegmentSub1, dtDEESegmentSub2, dtDEESegmentSub3) And blnSecondPass
             ProgressBar.Increment(6)
             Application.DoEvents()
-            gf_ValidatedImportDEENTFSExcel(dsDEENTFSExcel, dtErrList, strDEnENTFSSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEENTFSMain)
+            blnSecondPass = gf_ValidatedImportDEENTFSExcel(dsDEENTFSExcel, dtErrList, strDEnENTFSSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEENTFSMain) And blnSecondPass
             ProgressBar.Increment(6)
             Application.DoEvents()
-            gf_ValidatedImportDEECFExcel(dsDEECFExcel, dtErrList, strDEnECFSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEECFMain)
+            blnSecondPass = gf_ValidatedImportDEECFExcel(dsDEECFExcel, dtErrList, strDEnECFSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEECFMain) And blnSecondPass
             ProgressBar.Increment(6)
             Application.DoEvents()
-            gf_ValidatedImportDEEInterCoExcel(dsDEEInterCoExcel, dtErrList, strDEnEInterCoSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEEInterCoMain)
+            blnSecondPass = gf_ValidatedImportDEEInterCoExcel(dsDEEInterCoExcel, dtErrList, strDEnEInterCoSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEEInterCoMain) And blnSecondPass
             ProgressBar.Increment(3)
             Application.DoEvents()
-            gf_ValidatedImportDEEJrExcel(dsDEEJrExcel, dtErrList, strDEnEJrSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEEJrMain)
+            blnSecondPass = gf_ValidatedImportDEEJrExcel(dsDEEJrExcel, dtErrList, strDEnEJrSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEEJrMain) And blnSecondPass
             ProgressBar.Increment(3)
             Application.DoEvents()
 
@@ -507,6 +507,13 @@ Partial Public Class clsAutomationDEETemptSetup
                 pclsAutomationEntReference.gf_ExportErrorWorkSheet(strDefaultLoc, dtErrList, strErrorWsNme, strDEETemptSetupWSName)
 
                 gclsError.gf_ErrorHandler("Import failed. Please refer to """ & strErrorWsNme & """ worksheet for more information", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                ProgressBar.Value = 0
+                Return False
+            End If
+            ' A pass stopped by an exception, such as a failed lookup query, logs no row but may
+            ' leave its table partly filled, so nothing is written.
+            If Not blnSecondPass Then
+                gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
                 Return False
             End If
