@@ -578,7 +578,7 @@ Partial Public Class clsAutomationCFTemplate
         Catch ex As Exception
             ' Any exception from a query or a column copy lands here. The remaining queries
             ' are skipped, and the caller sees False, with whatever rows were already added.
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

@@ -208,7 +208,10 @@ Partial Public Class clsAutomationCFTemplate
 
             ' Fills the tables only after their columns exist, using the group or entity code
             ' chosen above.
-            gf_InitializeExportDataTable(lblnGroup, strGroupCodeEntityCode)
+            If gf_InitializeExportDataTable(lblnGroup, strGroupCodeEntityCode) = False Then
+                gf_ExportCFTemplate = False
+                Exit Function
+            End If
 
             'Sectioin for export excel report
             Dim strSelectionFormula As String = ""

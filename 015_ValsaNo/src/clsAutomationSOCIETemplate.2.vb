@@ -400,7 +400,7 @@ Partial Public Class clsAutomationSOCIETemplate
             ' Every failure lands here, including a missing export table or column. The method
             ' then reports False rather than throwing. Rows already added to earlier tables are
             ' not removed.
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

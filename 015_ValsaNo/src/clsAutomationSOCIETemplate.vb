@@ -205,7 +205,9 @@ Partial Public Class clsAutomationSOCIETemplate
             gf_BuildDatatable()
 
             'Initial table for export 
-            gf_InitializeExportDataTable(blnGrp, sCode)
+            If gf_InitializeExportDataTable(blnGrp, sCode) = False Then
+                Return False
+            End If
 
             'Save to excel
             Dim rptView As New Microsoft.Reporting.WinForms.ReportViewer

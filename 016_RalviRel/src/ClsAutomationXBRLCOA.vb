@@ -2549,7 +2549,10 @@ Public Class clsAutomationXBRLCOA
 
             Call gf_ClearDatatable()
 
-            Call gf_InitializeExportDataTable(cboXBRLSet)
+            If gf_InitializeExportDataTable(cboXBRLSet) = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             sErrMsg = ""
 
@@ -2830,7 +2833,7 @@ Public Class clsAutomationXBRLCOA
                                                                                 dtExportValueType, _
                                                                                 dtExportEntity)
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

@@ -1678,12 +1678,14 @@ Public Class clsAutomationCFTranDesc
 
             ' dtExportMain gets columns only, with no rows, and becomes the blank import sheet.
             Call gf_BuildDatatable(dtExportMain, strDataTableTypeCFTran)
-            Call gf_InitializeExportDataTable(dtExportOld, strDataTableTypeCFTran)
-
-            pclsAutomationCOA.gf_InitializeExportDataTable(dtExportNewCat, strDataTableTypeNewCat, 0)
-            pclsAutomationCOA.gf_InitializeExportDataTable(dtExportMainCat, strDataTableTypeMainCat, 5)
-            pclsAutomationCOA.gf_InitializeExportDataTable(dtExportSubCat, strDataTableTypeSubCat, 6)
-            Call gf_InitializeExportDataTable(dtExportIntercoCF, strDataTableIntercoCF)
+            If gf_InitializeExportDataTable(dtExportOld, strDataTableTypeCFTran) = False OrElse _
+               pclsAutomationCOA.gf_InitializeExportDataTable(dtExportNewCat, strDataTableTypeNewCat, 0) = False OrElse _
+               pclsAutomationCOA.gf_InitializeExportDataTable(dtExportMainCat, strDataTableTypeMainCat, 5) = False OrElse _
+               pclsAutomationCOA.gf_InitializeExportDataTable(dtExportSubCat, strDataTableTypeSubCat, 6) = False OrElse _
+               gf_InitializeExportDataTable(dtExportIntercoCF, strDataTableIntercoCF) = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             sError = ""
             objRVMain = New ReportViewer
@@ -1838,7 +1840,7 @@ Public Class clsAutomationCFTranDesc
             End If
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

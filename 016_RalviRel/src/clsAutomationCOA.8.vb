@@ -378,15 +378,18 @@ lcmdParameter4.Value, "", "", "", "", "", "", "", "", "", "Insert", True) = Fals
             gf_BuildDatatable(dtExportMain, strDataTableTypeExcel)
             ' The trailing number is passed through to gf_InitializeExportDataTable for each
             ' table; the level tables get 1 to 4 and the category tables 5 and 6.
-            gf_InitializeExportDataTable(dtExportOld, strDataTableTypeExcel, 0)
-            gf_InitializeExportDataTable(dtExportL1, strDataTableTypeCode, 1)
-            gf_InitializeExportDataTable(dtExportL2, strDataTableTypeCode, 2)
-            gf_InitializeExportDataTable(dtExportL3, strDataTableTypeCode, 3)
-            gf_InitializeExportDataTable(dtExportL4, strDataTableTypeCode, 4)
-            gf_InitializeExportDataTable(dtExportSegment, strDataTableTypeSegment, 0)
-            gf_InitializeExportDataTable(dtExportNewCat, strDataTableTypeNewCat, 0)
-            gf_InitializeExportDataTable(dtExportMainCat, strDataTableTypeMainCat, 5)
-            gf_InitializeExportDataTable(dtExportSubCat, strDataTableTypeSubCat, 6)
+            If gf_InitializeExportDataTable(dtExportOld, strDataTableTypeExcel, 0) = False OrElse _
+               gf_InitializeExportDataTable(dtExportL1, strDataTableTypeCode, 1) = False OrElse _
+               gf_InitializeExportDataTable(dtExportL2, strDataTableTypeCode, 2) = False OrElse _
+               gf_InitializeExportDataTable(dtExportL3, strDataTableTypeCode, 3) = False OrElse _
+               gf_InitializeExportDataTable(dtExportL4, strDataTableTypeCode, 4) = False OrElse _
+               gf_InitializeExportDataTable(dtExportSegment, strDataTableTypeSegment, 0) = False OrElse _
+               gf_InitializeExportDataTable(dtExportNewCat, strDataTableTypeNewCat, 0) = False OrElse _
+               gf_InitializeExportDataTable(dtExportMainCat, strDataTableTypeMainCat, 5) = False OrElse _
+               gf_InitializeExportDataTable(dtExportSubCat, strDataTableTypeSubCat, 6) = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             lstrParameter = ""
             lReportView = New Microsoft.Reporting.WinForms.ReportViewer

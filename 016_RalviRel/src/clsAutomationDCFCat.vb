@@ -2679,7 +2679,10 @@ Public Class clsAutomationDCFCat
             gf_ClearDatatable()
 
             'Initailze the data table
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             'Begin export process
 

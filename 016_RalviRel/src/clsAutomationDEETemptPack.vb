@@ -1348,7 +1348,10 @@ Public Class clsAutomationDEETemptPack
 
             '4 SP DataTable File   
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             strParameter = ""
             rptDevXLSTemplate = New ReportViewer

@@ -308,7 +308,10 @@ Partial Public Class clsAutomationDEETemptSetup
             ' Resets the export tables before the new run, so rows and columns from a previous
             ' export never carry over.
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             sParameterName = ""
             viewer = New Microsoft.Reporting.WinForms.ReportViewer

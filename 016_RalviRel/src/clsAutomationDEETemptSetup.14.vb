@@ -569,7 +569,7 @@ Partial Public Class clsAutomationDEETemptSetup
         Catch ex As Exception
             ' Any failure, whether in a query or in a row copy, ends up here. Rows already added
             ' to earlier tables stay in place.
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             blnResult = False
         End Try
 

@@ -1395,7 +1395,10 @@ lblExist:
             'First of all, clear all datatable
             gf_ClearDatatable()
             'To get all the data into DataTable
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             sConstr = ""
             rptViewer = New Microsoft.Reporting.WinForms.ReportViewer
@@ -1694,7 +1697,7 @@ lblExist:
             End With
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

@@ -1821,7 +1821,10 @@ Public Class clsAutomationNTFSSub
             ' Clearing and refilling run on every export, so the template always reflects the
             ' database at the time of export.
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             strCompany = ""
             Dim rptInstance As New Microsoft.Reporting.WinForms.ReportViewer
@@ -1948,7 +1951,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

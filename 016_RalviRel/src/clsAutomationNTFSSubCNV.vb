@@ -1234,7 +1234,10 @@ Public Class clsAutomationNTFSSubCNV
             gf_ClearDatatable()
 
             'Initialise datatable after clearing
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                blnValidate = False
+                Exit Try
+            End If
 
             'Excel Generate
             reportheader = ""

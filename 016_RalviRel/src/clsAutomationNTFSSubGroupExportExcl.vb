@@ -1801,7 +1801,10 @@ Public Class clsAutomationNTFSSubGroupExportExcl
             ' exports.
             Call gf_ClearDatatable()
 
-            Call gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             strCompanyName = ""
 
@@ -2005,7 +2008,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

@@ -1727,7 +1727,10 @@ Public Class clsAutomationNTFSSubGroupNature
             ' The export tables are class fields reused by each export. gf_ClearDatatable above
             ' empties them and rebuilds their columns, so rows from an earlier export do not
             ' accumulate.
-            Call gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             'For Report Viewer
             strSheetName = ""
@@ -1928,7 +1931,7 @@ Public Class clsAutomationNTFSSubGroupNature
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

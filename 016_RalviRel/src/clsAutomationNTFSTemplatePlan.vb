@@ -1039,7 +1039,9 @@ Public Class clsAutomationNTFSTemplatePlan
             End If
 
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                Return False
+            End If
 
             sCaption = ""
 
@@ -1159,7 +1161,7 @@ Public Class clsAutomationNTFSTemplatePlan
             End With
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
             Exit Function
 

@@ -1981,7 +1981,10 @@ Public Class clsAutomationNTFSTranx
             ' columns A to L.
             gf_ClearDatatable()
 
-            Call gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             Dim strUnderlineItemProcess As String = CType("", String)
 
@@ -2109,7 +2112,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

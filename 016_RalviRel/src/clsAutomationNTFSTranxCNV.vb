@@ -1154,7 +1154,10 @@ Public Class clsAutomationNTFSTranxCNV
 
             ' Create datatable to store Data
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             'Export process
             Dim strConditions As String = ""
@@ -1343,7 +1346,7 @@ Public Class clsAutomationNTFSTranxCNV
             End With
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

@@ -1485,7 +1485,10 @@ Public Class clsAutomationNTFSVarPost
             gf_ClearDatatable()
 
             'Retrieve Variance Posting 
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             Dim sCondition As String = ""
 
@@ -1868,7 +1871,7 @@ Public Class clsAutomationNTFSVarPost
             End With
 
         Catch ex As Exception
-            GlobalModule.gclsError.gf_ErrorHandler(ex, False)
+            GlobalModule.gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

@@ -1517,7 +1517,10 @@ Public Class clsAutomationOCITranx
             End If
             'Clear all datatable
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
             strWhereClause = ""
             rpVwr = New Microsoft.Reporting.WinForms.ReportViewer
             strReportFileName = "OCITranxAutomation.rdlc"
@@ -1688,7 +1691,7 @@ Public Class clsAutomationOCITranx
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
 
 

@@ -2038,7 +2038,10 @@ Public Class clsAutomationRJESetup
             ' The export tables are class fields reused by every export. Rows and columns are
             ' cleared and rebuilt first, or a second export would repeat rows.
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
             strFullPath = ""
 
             rptViewer = New ReportViewer
@@ -2204,7 +2207,7 @@ Public Class clsAutomationRJESetup
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

@@ -1458,7 +1458,9 @@ Public Class clsAutomationRJESetupGroup
             ' The export tables are class-level and reused across exports. This call empties them
             ' and rebuilds their columns, and it must run before they are filled by column name.
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                Return False
+            End If
 
             sValue = ""
 
@@ -1644,7 +1646,7 @@ Public Class clsAutomationRJESetupGroup
             End If
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

@@ -1362,7 +1362,10 @@ Public Class clsAutomationSOCIETranx
             ' columns that gf_InitializeExportDataTable fills by name.
             gf_ClearDatatable()
             'Initialize the datatable
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             'Create new report
             sHeaderName = ""
@@ -1502,7 +1505,7 @@ Public Class clsAutomationSOCIETranx
             End With
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

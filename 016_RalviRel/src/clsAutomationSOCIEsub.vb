@@ -1637,7 +1637,10 @@ Public Class clsAutomationSOCIESub
             Call gf_ClearDatatable()
 
             '*call Initialize DataTable
-            Call gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             ' The tables are cleared and rebuilt before the report runs, so a second export never
             ' repeats the rows of the first.
@@ -1837,7 +1840,7 @@ Public Class clsAutomationSOCIESub
             End With
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

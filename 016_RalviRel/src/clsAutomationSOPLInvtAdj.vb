@@ -1035,7 +1035,10 @@ Public Class clsAutomationSOPLInvtAdj
             End If
 
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             dsADO = ""
             rptRP = New ReportViewer

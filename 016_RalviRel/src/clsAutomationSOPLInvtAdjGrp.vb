@@ -1355,7 +1355,10 @@ Public Class clsAutomationSOPLInvtAdjGrp
             ' and their columns rebuilt before each export.
             Call gf_ClearDatatable()
 
-            Call gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             pStrGroupDesc = ""
 
@@ -1543,7 +1546,7 @@ Public Class clsAutomationSOPLInvtAdjGrp
 
         Catch ex As Exception
 
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
 
             gf_InitializeExportDataTable = False
 

@@ -1999,7 +1999,10 @@ Public Class clsAutomationSmallExclList
             ' For Export, clear first
             gf_ClearDatatable()
 
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             sOutput = ""
 
@@ -2271,7 +2274,7 @@ Public Class clsAutomationSmallExclList
             End With
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

@@ -1598,7 +1598,10 @@ Public Class clsAutomationXBRLCat
 
             gf_ClearDatatable()
 
-            gf_InitializeExportDataTable(chkWithRecord, cboXBRLSet)
+            If gf_InitializeExportDataTable(chkWithRecord, cboXBRLSet) = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             'ExcelExport
             Dim strError As String = ""
@@ -1719,7 +1722,7 @@ Public Class clsAutomationXBRLCat
 
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

@@ -100,7 +100,10 @@ Partial Public Class clsAutomationXBRLItem
             gf_IntializeForm(cboXBRLSet, sTitleInRange, sBlankLineCount)
             ''Initialize default value to datatable 
             gf_ClearDatatable()
-            gf_InitializeExportDataTable(chkWithRecord, cboXBRLSet, sTitleInRange, sBlankLineCount)
+            If gf_InitializeExportDataTable(chkWithRecord, cboXBRLSet, sTitleInRange, sBlankLineCount) = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
             ''Excel setting
             sExcludedWS = ""
             Dim rpDocument As New Microsoft.Reporting.WinForms.ReportViewer

@@ -299,7 +299,7 @@ Partial Public Class clsAutomationXBRLItem
         Catch ex As Exception
             ' Any failure lands here, including a missing column in one of the export tables.
             ' Tables already filled before the failure keep their added rows.
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
 
             ' A False result can come with partly filled tables, since rows added before the error
             ' are not removed.

@@ -445,7 +445,10 @@ Partial Public Class clsAutomationXBRLNotes
             ' Export tables are cleared before they are rebuilt for the chosen set, so rows from
             ' an earlier export do not carry over.
             gf_ClearDatatable()
-            gf_InitializeExportDataTable(cboXBRLSet)
+            If gf_InitializeExportDataTable(cboXBRLSet) = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             strGroupName = ""
             conRptViewer = New ReportViewer

@@ -465,7 +465,7 @@ Partial Public Class clsAutomationXBRLNotes
             ' Tables filled by the steps that finished before the failure keep their rows. Later
             ' tables stay empty, so a False result can leave a partly filled export.
             epException = ex
-            gclsError.gf_ErrorHandler(epException, False)
+            gclsError.gf_ErrorHandler(epException, True)
             Gf_InitializeExportDataTable = False
         End Try
     End Function

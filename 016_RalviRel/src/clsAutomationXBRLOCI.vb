@@ -1459,7 +1459,10 @@ Public Class clsAutomationXBRLOCI
             ' columns and rebuilds the schema before filling them.
             Call gf_ClearDatatable()
 
-            Call gf_InitializeExportDataTable(cboXBRLSet)
+            If gf_InitializeExportDataTable(cboXBRLSet) = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             sReportTitle = ""
             reportTemp = New Microsoft.Reporting.WinForms.ReportViewer
@@ -1745,7 +1748,7 @@ Public Class clsAutomationXBRLOCI
             '/* dump common data */
             Call pclsAutomationXBRLCOA.gf_InitializeExportDataTableCommon(cboXBRLSet, "3", dtExportRowException, dtExportObreRixSource, dtExportTaxonomyItem, dtExportNature, dtExportValueType, dtExportEntity)
         Catch ex As Exception
-            GlobalModule.gclsError.gf_ErrorHandler(ex, False)
+            GlobalModule.gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

@@ -820,7 +820,9 @@ Public Class clsAutomationXBRLSOCIE
             End If
 
             Call gf_ClearDatatable()
-            Call gf_InitializeExportDataTable(cboXBRLSet)
+            If gf_InitializeExportDataTable(cboXBRLSet) = False Then
+                Return False
+            End If
 
             Call pclsConvertingRuleSetupBatch.gf_ExecuteExcel(True, New Microsoft.Reporting.WinForms.ReportViewer, lDSExport, "XBRLTaxonomy_SOCIELinkage_Automation", _
                                                              "DS_Temp_Rpt_QuanliyingSummary", "XBRLSOCIEAutomation.rdlc", sFileName, "ABC", "", sPath, "")
@@ -962,7 +964,7 @@ Public Class clsAutomationXBRLSOCIE
             Call pclsAutomationXBRLNotes.gf_InitializeExportDataTableCat(cboXBRLSet, strObreRixSource, dtExportColException, dtExportTaxonomyCat)
             Call pclsAutomationXBRLCOA.gf_InitializeExportDataTableCommon(cboXBRLSet, strObreRixSource, dtExportRowException, dtExportObreRixSource, dtExportTaxonomyItem, dtExportNature, dtExportValueType, dtExportEntity)
         Catch ex As Exception
-            GlobalModule.gclsError.gf_ErrorHandler(ex, False)
+            GlobalModule.gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function

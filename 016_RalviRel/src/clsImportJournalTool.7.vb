@@ -312,13 +312,15 @@ Partial Public Class clsImportJournalTool
             ' gf_InitializeExportDataTable can fill it when chkWithRecord is ticked.
             gf_ClearDatatable()
             gf_BuildDatatable(dtExportJournal, strDataTableTypeExcel)
-            gf_InitializeExportDataTable(chkWithRecord, cboFromPeriod, cboToPeriod)
-            gf_InitializeExportDataTable(dtExportSubGroup, 0)
-            gf_InitializeExportDataTable(dtExportEntity, 1)
-            gf_InitializeExportDataTable(dtExportCOA, 2)
-            gf_InitializeExportDataTable(dtExportBizSeg, 3)
-            gf_InitializeExportDataTable(dtExportCustLoc, 4)
-            gf_InitializeExportDataTable(dtExportAssetsLoc, 5)
+            If gf_InitializeExportDataTable(chkWithRecord, cboFromPeriod, cboToPeriod) = False OrElse _
+               gf_InitializeExportDataTable(dtExportSubGroup, 0) = False OrElse _
+               gf_InitializeExportDataTable(dtExportEntity, 1) = False OrElse _
+               gf_InitializeExportDataTable(dtExportCOA, 2) = False OrElse _
+               gf_InitializeExportDataTable(dtExportBizSeg, 3) = False OrElse _
+               gf_InitializeExportDataTable(dtExportCustLoc, 4) = False OrElse _
+               gf_InitializeExportDataTable(dtExportAssetsLoc, 5) = False Then
+                Return False
+            End If
 
             Dim strEm As String = ""
 
@@ -409,7 +411,7 @@ Partial Public Class clsImportJournalTool
                 End With
             End If
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
