@@ -378,10 +378,8 @@ Public Class W_BatchNTFS_Tranx
                     If OpenDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                         .Select()
                         ' Only the file name is stored, without its folder, so the folder always
-                        ' comes from txtImportLocation. Cancelling the dialog clears the cell.
+                        ' comes from txtImportLocation. Cancelling the dialog keeps the cell.
                         .CurrentCell.Value = System.IO.Path.GetFileName(OpenDialog.FileName)
-                    Else
-                        .CurrentCell.Value = ""
                     End If
                 End With
             End If
@@ -449,7 +447,7 @@ Public Class W_BatchNTFS_Tranx
         End If
     End Sub
     ''' <summary>
-    ''' The form closes only when rights, validation and save all succeed. Exceptions are swallowed
+    ''' The form closes only when rights, validation and save all succeed. Exceptions are reported
     ''' and the form stays open.
     ''' </summary>
     Private Sub tlbBsForm_SaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
@@ -471,6 +469,7 @@ Public Class W_BatchNTFS_Tranx
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     ''' <summary>
@@ -500,6 +499,7 @@ Public Class W_BatchNTFS_Tranx
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
         End Try
     End Sub

@@ -352,6 +352,7 @@ Public Class W_Batch_CashFlow_Extra
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         Finally
 
@@ -384,6 +385,7 @@ Public Class W_Batch_CashFlow_Extra
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         Finally
 
 
@@ -716,9 +718,6 @@ Public Class W_Batch_CashFlow_Extra
                         ' Only the file name is stored. The folder always comes from
                         ' txtImportLocation.
                         .CurrentCell.Value = System.IO.Path.GetFileName(OpenDialog.FileName)
-                    Else
-                        ' Cancelling the dialog clears the cell, so any earlier file name is lost.
-                        .CurrentCell.Value = ""
                     End If
                 End With
 

@@ -131,6 +131,7 @@ Partial Public Class clsAutomationAdvInterCoStock
         Dim MainRow, JVRow As DataRow()
         Dim EntityRowFilter As DataRow()
         Dim lngReImportExistRecord As Integer
+        Dim blnTransBegun As Boolean = False
         Dim tblInvCodeSetup, tblInvCodeSetupEntity, tblInvCodeSetupJV As DataTable
 
         Try
@@ -170,9 +171,9 @@ Partial Public Class clsAutomationAdvInterCoStock
 
 
             Dim iPos As Integer = 0
-            ' IndexOf is case-sensitive and matches anywhere in the path, so "Book.xlsx" is left
+            ' The match ignores case and matches anywhere in the path, so "Book.xlsx" is left
             ' as it is while a path without ".xls" gets the extension added.
-            iPos = objFilePath.IndexOf(".xls")
+            iPos = objFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iPos = -1 Then
                 objFilePath &= ".xls"
@@ -180,6 +181,7 @@ Partial Public Class clsAutomationAdvInterCoStock
 
             If FMergeBusiness.clsExtended.gf_ValidateExcelFileIsOpen(objFilePath, strErrMsg) = False Then
                 gclsError.gf_ErrorHandler(strErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
+                FMergeBusiness.clsExtended.gf_KillExcelProcess(objExcel, xlWorkBook)
                 gf_ImportInvStockSetup = False
                 Exit Try
             End If
@@ -371,17 +373,17 @@ Partial Public Class clsAutomationAdvInterCoStock
 
             ' The main sheet must be processed first, because the entity and JV passes below take
             ' the filled tblInvCodeSetup as input.
-            Call gf_ValidatedImportInvCodeSetupExcel(dsMainData, dtErrorWsTable, strInvCodeSetupWsName, tblInvCodeSetup)
+            Dim blnSecondPass As Boolean = gf_ValidatedImportInvCodeSetupExcel(dsMainData, dtErrorWsTable, strInvCodeSetupWsName, tblInvCodeSetup)
 
             ProgressBar.Increment(20)
             Application.DoEvents()
 
-            Call gf_ValidatedImportInvCodeSetupEntityExcel(dsEntityData, dtErrorWsTable, strInvCodeSetup_EntityWsName, strInvCodeSetupWsName, tblInvCodeSetup, tblInvCodeSetupEntity)
+            blnSecondPass = gf_ValidatedImportInvCodeSetupEntityExcel(dsEntityData, dtErrorWsTable, strInvCodeSetup_EntityWsName, strInvCodeSetupWsName, tblInvCodeSetup, tblInvCodeSetupEntity) And blnSecondPass
 
             ProgressBar.Increment(10)
             Application.DoEvents()
 
-            Call gf_ValidatedImportInvCodeSetupJVExcel(dsJVData, dtErrorWsTable, strInvCodeSetup_JVWsName, strInvCodeSetupWsName, tblInvCodeSetup, tblInvCodeSetupJV)
+            blnSecondPass = gf_ValidatedImportInvCodeSetupJVExcel(dsJVData, dtErrorWsTable, strInvCodeSetup_JVWsName, strInvCodeSetupWsName, tblInvCodeSetup, tblInvCodeSetupJV) And blnSecondPass
 
             ProgressBar.Increment(10)
             Application.DoEvents()
@@ -395,6 +397,15 @@ Partial Public Class clsAutomationAdvInterCoStock
                                                                    Me.strInvCodeSetupWsName)
 
                 gclsError.gf_ErrorHandler("Import failed. Please refer to """ & Me.strErrorWsNme & """ worksheet for more information", MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
+                ProgressBar.Value = 0
+                gf_ImportInvStockSetup = False
+                Exit Try
+            End If
+
+            ' A pass stopped by an exception, such as a failed lookup query, logs no row but may
+            ' leave its table partly filled, so nothing is written.
+            If Not blnSecondPass Then
+                gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
                 ProgressBar.Value = 0
                 gf_ImportInvStockSetup = False
                 Exit Try
@@ -429,6 +440,7 @@ Partial Public Class clsAutomationAdvInterCoStock
             ' The audit entry and the stock codes are written in one transaction. A failure in
             ' either one rolls back both, and commit happens only after both succeed.
             FMergeBusiness.clsConnection.gf_BeginTrans()
+            blnTransBegun = True
 
             ' The audit row records the form name, the file path and the action "Import".
             If Not FMergeBusiness.clsExtended.gf_AuditTrialInsert(sFormName, objFilePath, "", "", "", "", "", "", "", "", "", "", "", "", "Import", True, "") Then
@@ -450,11 +462,15 @@ Partial Public Class clsAutomationAdvInterCoStock
             End If
 
             FMergeBusiness.clsConnection.gf_CommitTrans()
+            blnTransBegun = False
 
             ProgressBar.Increment(8)
             Application.DoEvents()
 
         Catch ex As Exception
+            If blnTransBegun Then
+                FMergeBusiness.clsConnection.gf_RollbackTrans()
+            End If
             gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
             FMergeBusiness.clsExtended.gf_KillExcelProcess(objExcel, xlWorkBook)
             gf_ImportInvStockSetup = False

@@ -183,10 +183,10 @@ Public Class clsAutomationCFTranDesc
             gf_BuildDatatable(dtErrorLog, strDataTableTypeError)
             gf_BuildImportDataTable(dtblCFTranDesc, dtblSubCategory)
             Dim iPos As Integer = 0
-            ' The match is case-sensitive and can occur anywhere in the path, so ".xlsx" also
+            ' The match ignores case and can occur anywhere in the path, so ".xlsx" also
             ' counts as found. Only paths without it get ".xls" appended, for example "C:\T\book"
             ' becomes "C:\T\book.xls".
-            iPos = strFilePath.IndexOf(".xls")
+            iPos = strFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iPos = -1 Then
                 strFilePath = strFilePath & ".xls"
             End If
@@ -194,6 +194,7 @@ Public Class clsAutomationCFTranDesc
             ' interop and later rewrites it.
             If FMergeBusiness.clsExtended.gf_ValidateExcelFileIsOpen(strFilePath, strError) = False Then
                 gclsError.gf_ErrorHandler(CType(strError, String), MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                FMergeBusiness.clsExtended.gf_KillExcelProcess(ExcelApp, ExcelWorkBook)
                 gf_ImportCFTranDesc = False
                 Exit Function
             End If
@@ -966,7 +967,7 @@ Public Class clsAutomationCFTranDesc
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_ValidatedImportCFExcel = False
         End Try
     End Function
@@ -1202,13 +1203,14 @@ Public Class clsAutomationCFTranDesc
 
         Catch ex As Exception
             gf_ValidatedCF = False
+            Throw
         End Try
     End Function
 
 
     ''' <summary>
     ''' Returns True when the group already has this code with a different description. A query
-    ''' failure also returns False.
+    ''' failure is passed on to the caller.
     ''' </summary>
     Public Function gf_ValidatedCFDuplicate(ByRef sCode As String, ByRef sDesc As String, ByRef sOtherGroupFileCode As String) As Boolean
         'same code with differnt description
@@ -1246,6 +1248,7 @@ Public Class clsAutomationCFTranDesc
 
         Catch ex As Exception
             gf_ValidatedCFDuplicate = False
+            Throw
         End Try
     End Function
 
@@ -1287,6 +1290,7 @@ Public Class clsAutomationCFTranDesc
 
         Catch ex As Exception
             gf_ValidatedCFTransDescDuplicate = False
+            Throw
         End Try
     End Function
 
@@ -1496,6 +1500,7 @@ Public Class clsAutomationCFTranDesc
                         ' Description, header, interco setting and the insert/update choice all
                         ' come from the first row collected for the code. The detail loop below
                         ' then walks every row for that code.
+                        sLogDesc2 = ""
                         sFinHeaderCode = FMergeBusiness.clsExtended.IsDBStrNull(drCFTran(0).Item("Fin_TransactionHeaderCode"))
                         If sFinHeaderCode = "" Then
                             sStoredProcedure = "Finproc_M_CashFlow_TransactionHeaderInsert" 'Insert
@@ -1546,7 +1551,7 @@ Public Class clsAutomationCFTranDesc
                             ' After an insert, the output parameter holds the new key. It is
                             ' copied into prmFin_TransactionHeaderCode so that the detail rows
                             ' below attach to the record just created.
-                            If Not prmFinTransactionHeaderCodeReturn.Value = Nothing Then
+                            If sFinHeaderCode = "" AndAlso Not prmFinTransactionHeaderCodeReturn.Value = Nothing Then
                                 prmFin_TransactionHeaderCode.Value = prmFinTransactionHeaderCodeReturn.Value
                             Else
                                 prmFin_TransactionHeaderCode.Value = sFinHeaderCode
@@ -1623,6 +1628,8 @@ Public Class clsAutomationCFTranDesc
             End If
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_SaveCFTranHeaderDetail = False
         End Try
 
     End Function
@@ -1671,12 +1678,14 @@ Public Class clsAutomationCFTranDesc
 
             ' dtExportMain gets columns only, with no rows, and becomes the blank import sheet.
             Call gf_BuildDatatable(dtExportMain, strDataTableTypeCFTran)
-            Call gf_InitializeExportDataTable(dtExportOld, strDataTableTypeCFTran)
-
-            pclsAutomationCOA.gf_InitializeExportDataTable(dtExportNewCat, strDataTableTypeNewCat, 0)
-            pclsAutomationCOA.gf_InitializeExportDataTable(dtExportMainCat, strDataTableTypeMainCat, 5)
-            pclsAutomationCOA.gf_InitializeExportDataTable(dtExportSubCat, strDataTableTypeSubCat, 6)
-            Call gf_InitializeExportDataTable(dtExportIntercoCF, strDataTableIntercoCF)
+            If gf_InitializeExportDataTable(dtExportOld, strDataTableTypeCFTran) = False OrElse _
+               pclsAutomationCOA.gf_InitializeExportDataTable(dtExportNewCat, strDataTableTypeNewCat, 0) = False OrElse _
+               pclsAutomationCOA.gf_InitializeExportDataTable(dtExportMainCat, strDataTableTypeMainCat, 5) = False OrElse _
+               pclsAutomationCOA.gf_InitializeExportDataTable(dtExportSubCat, strDataTableTypeSubCat, 6) = False OrElse _
+               gf_InitializeExportDataTable(dtExportIntercoCF, strDataTableIntercoCF) = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             sError = ""
             objRVMain = New ReportViewer
@@ -1831,14 +1840,14 @@ Public Class clsAutomationCFTranDesc
             End If
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
 
     ''' <summary>
     ''' Renames Sheet1 to Sheet6 to the names used by the template. The first row is deleted on
-    ''' every sheet except the import sheet. Any failure is swallowed after Excel is shut.
+    ''' every sheet except the import sheet. Any failure is passed on to the caller after Excel is shut.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, ByRef strFileName As String) As Boolean
         Dim ExcelApp As New Microsoft.Office.Interop.Excel.Application
@@ -1888,6 +1897,7 @@ Public Class clsAutomationCFTranDesc
         Catch ex As Exception
             ExcelApp.DisplayAlerts = False
             FMergeBusiness.clsExtended.gf_KillExcelProcess(ExcelApp, ExcelWorkBook)
+            Throw
         End Try
 
     End Function

@@ -136,10 +136,11 @@ Public Class clsAutomationDEETemptPack
             gf_BuildImportDataTable(dtblDEETempPackMain, dtblDEETempPackDetail, dtblDEETemptPackType, dtblDEETemptPackTypeDataSource)
             blnDEETempPackWSExist = False
             iStartPos = 0
-            iStartPos = strLoc.IndexOf(".xls")
+            iStartPos = strLoc.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iStartPos = -1 Then strLoc = strLoc & ".xls"
             If clsExtended.gf_ValidateExcelFileIsOpen(strLoc, lErrMessage) = False Then
                 gclsError.gf_ErrorHandler(lErrMessage, System.Windows.Forms.MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(xlApp, xlWorkBook)
                 gf_ImportDEETemptPack = False
                 Exit Function
             End If
@@ -210,7 +211,11 @@ Public Class clsAutomationDEETemptPack
 
             System.Windows.Forms.Application.DoEvents()
             dtblErrorLog.Rows.Clear()
-            gf_ValidatedImportDEETemptPackExcel(dsRefEntityExcel, dtblErrorLog, strDEETemptPackWSName, dtblDEETempPackMain, dtblDEETempPackDetail, dtblDEETemptPackType, dtblDEETemptPackTypeDataSource)
+            If gf_ValidatedImportDEETemptPackExcel(dsRefEntityExcel, dtblErrorLog, strDEETemptPackWSName, dtblDEETempPackMain, dtblDEETempPackDetail, dtblDEETemptPackType, dtblDEETemptPackTypeDataSource) = False AndAlso dtblErrorLog.Rows.Count = 0 Then
+                ProgressBar.Value = 0
+                gf_ImportDEETemptPack = False
+                Exit Function
+            End If
             ProgressBar.Increment(30)
             System.Windows.Forms.Application.DoEvents()
 
@@ -854,7 +859,7 @@ Public Class clsAutomationDEETemptPack
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedDEETemptPackCodeDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -886,7 +891,7 @@ Public Class clsAutomationDEETemptPack
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedDEETemptPackCodeDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1343,7 +1348,10 @@ Public Class clsAutomationDEETemptPack
 
             '4 SP DataTable File   
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             strParameter = ""
             rptDevXLSTemplate = New ReportViewer
@@ -1565,6 +1573,7 @@ Public Class clsAutomationDEETemptPack
         Catch ex As Exception
             xlapp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(xlapp, xlworkbook)
+            Throw
         End Try
     End Function
 

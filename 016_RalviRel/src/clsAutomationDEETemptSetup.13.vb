@@ -55,8 +55,11 @@ Partial Public Class clsAutomationDEETemptSetup
                 End If
             End With
 
-        Catch ex As Exception
+            gf_RetrieveRecord = True
 
+        Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_RetrieveRecord = False
         End Try
 
     End Function
@@ -305,7 +308,10 @@ Partial Public Class clsAutomationDEETemptSetup
             ' Resets the export tables before the new run, so rows and columns from a previous
             ' export never carry over.
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             sParameterName = ""
             viewer = New Microsoft.Reporting.WinForms.ReportViewer

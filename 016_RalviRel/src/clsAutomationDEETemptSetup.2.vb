@@ -119,9 +119,9 @@ Partial Public Class clsAutomationDEETemptSetup
 
             strErr = ""
             intIsExcel = 0
-            ' IndexOf is case-sensitive and matches ".xls" anywhere in the path. "Setup" becomes
-            ' "Setup.xls", "Setup.xlsx" is left as is, and "Setup.XLS" becomes "Setup.XLS.xls".
-            intIsExcel = strDefaultLoc.IndexOf(".xls")
+            ' IndexOf ignores case and matches ".xls" anywhere in the path. "Setup" becomes
+            ' "Setup.xls", while "Setup.xlsx" and "Setup.XLS" are left as is.
+            intIsExcel = strDefaultLoc.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If intIsExcel = -1 Then
                 strDefaultLoc &= ".xls"
@@ -131,6 +131,7 @@ Partial Public Class clsAutomationDEETemptSetup
             ' opened.
             If gf_ValidateExcelFileIsOpen(strDefaultLoc, strErr) = False Then
                 gclsError.gf_ErrorHandler(strErr, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gf_KillExcelProcess(oExcelApp, oExcelBook)
                 gf_ImportEEETemptSetup = False
                 Exit Function
             End If
@@ -213,7 +214,7 @@ Partial Public Class clsAutomationDEETemptSetup
             ' Get last row with value
             intExcelLastRow_DEETemptSetup = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strDEETemptSetupWSName)
             intExcelLastRow_DEEBudget = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strDEnEBudgetSetupWSName)
-            intExcelLastRow_DEESegment = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strBizSegmentWSName)
+            intExcelLastRow_DEESegment = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strDEnESegmentSetupWSName)
             intExcelLastRow_DEENTFS = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strDEnENTFSSetupWSName)
             intExcelLastRow_DEECF = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strDEnECFSetupWSName)
             intExcelLastRow_DEEInterCo = pclsAutomationCOA.gf_FindLastRow(oExcelApp, oExcelBook, oWorkSheet, strDEnEInterCoSetupWSName)
@@ -477,27 +478,27 @@ Partial Public Class clsAutomationDEETemptSetup
             dtErrList.Rows.Clear()
 
             ' Validate the data from Excel and insert the valid data into data table
-            gf_ValidatedImportDEETemptSetupExcel(dsDEETemptSetupExcel, dtErrList, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtDEETemptSetupSub1, dtDEETemptSetupSub2)
+            Dim blnSecondPass As Boolean = gf_ValidatedImportDEETemptSetupExcel(dsDEETemptSetupExcel, dtErrList, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtDEETemptSetupSub1, dtDEETemptSetupSub2)
             ProgressBar.Increment(6)
             Application.DoEvents()
             ' Each child sheet receives dtImportDEETemptSetupMain, which is filled only by the
             ' main sheet call above. The main sheet must therefore stay first in this sequence.
-            gf_ValidatedImportDEEBudgetExcel(dsDEEBudgetExcel, dtErrList, strDEnEBudgetSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEEBudgetMain)
+            blnSecondPass = gf_ValidatedImportDEEBudgetExcel(dsDEEBudgetExcel, dtErrList, strDEnEBudgetSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEEBudgetMain) And blnSecondPass
             ProgressBar.Increment(6)
             Application.DoEvents()
-            gf_ValidatedImportDEESegmentExcel(dsDEESegmentExcel, dtErrList, strDEnESegmentSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEESegmentMain, dtDEESegmentSub1, dtDEESegmentSub2, dtDEESegmentSub3)
+            blnSecondPass = gf_ValidatedImportDEESegmentExcel(dsDEESegmentExcel, dtErrList, strDEnESegmentSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEESegmentMain, dtDEESegmentSub1, dtDEESegmentSub2, dtDEESegmentSub3) And blnSecondPass
             ProgressBar.Increment(6)
             Application.DoEvents()
-            gf_ValidatedImportDEENTFSExcel(dsDEENTFSExcel, dtErrList, strDEnENTFSSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEENTFSMain)
+            blnSecondPass = gf_ValidatedImportDEENTFSExcel(dsDEENTFSExcel, dtErrList, strDEnENTFSSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEENTFSMain) And blnSecondPass
             ProgressBar.Increment(6)
             Application.DoEvents()
-            gf_ValidatedImportDEECFExcel(dsDEECFExcel, dtErrList, strDEnECFSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEECFMain)
+            blnSecondPass = gf_ValidatedImportDEECFExcel(dsDEECFExcel, dtErrList, strDEnECFSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEECFMain) And blnSecondPass
             ProgressBar.Increment(6)
             Application.DoEvents()
-            gf_ValidatedImportDEEInterCoExcel(dsDEEInterCoExcel, dtErrList, strDEnEInterCoSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEEInterCoMain)
+            blnSecondPass = gf_ValidatedImportDEEInterCoExcel(dsDEEInterCoExcel, dtErrList, strDEnEInterCoSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEEInterCoMain) And blnSecondPass
             ProgressBar.Increment(3)
             Application.DoEvents()
-            gf_ValidatedImportDEEJrExcel(dsDEEJrExcel, dtErrList, strDEnEJrSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEEJrMain)
+            blnSecondPass = gf_ValidatedImportDEEJrExcel(dsDEEJrExcel, dtErrList, strDEnEJrSetupWSName, strDEETemptSetupWSName, dtImportDEETemptSetupMain, dtImportDEEJrMain) And blnSecondPass
             ProgressBar.Increment(3)
             Application.DoEvents()
 
@@ -506,6 +507,13 @@ Partial Public Class clsAutomationDEETemptSetup
                 pclsAutomationEntReference.gf_ExportErrorWorkSheet(strDefaultLoc, dtErrList, strErrorWsNme, strDEETemptSetupWSName)
 
                 gclsError.gf_ErrorHandler("Import failed. Please refer to """ & strErrorWsNme & """ worksheet for more information", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                ProgressBar.Value = 0
+                Return False
+            End If
+            ' A pass stopped by an exception, such as a failed lookup query, logs no row but may
+            ' leave its table partly filled, so nothing is written.
+            If Not blnSecondPass Then
+                gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
                 Return False
             End If

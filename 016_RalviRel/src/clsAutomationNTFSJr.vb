@@ -92,12 +92,13 @@ Public Class clsAutomationNTFSJr
             gf_BuildImportDataTable(dtblNTFSJEAllocationMain, dtblNTFSJEAllocationDetail)
             iRows = 0
 
-            If sPath.IndexOf(".xls") = -1 Then
+            If sPath.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase) = -1 Then
                 sPath = sPath & ".xls"
             End If
 
             If clsExtended.gf_ValidateExcelFileIsOpen(sPath, strError) = False Then
                 gclsError.gf_ErrorHandler(strError, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(objApp, objWb)
                 Return False
             End If
 
@@ -218,6 +219,7 @@ lblExist:
                 'Purpose: log the data inserted
                 If clsExtended.gf_AuditTrialInsert(sFormName, sPath, "", "", "", "", "", "", "", "", "", "", "", "", "Import", True, "") = False Then
                     gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                    FMergeBusiness.clsConnection.gf_RollbackTrans()
                     ProgressBar.Value = 0
                     gf_ImportNTFSJEAllocation = False
                     Exit Function
@@ -922,7 +924,7 @@ lblExist:
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSJEAllocation = False
+            Throw
         End Try
 
     End Function
@@ -969,7 +971,7 @@ lblExist:
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSJEAllocationDuplicated = False
+            Throw
         End Try
 
     End Function
@@ -1016,7 +1018,7 @@ lblExist:
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSJEAllocationDescDuplicated = False
+            Throw
         End Try
 
     End Function
@@ -1393,7 +1395,10 @@ lblExist:
             'First of all, clear all datatable
             gf_ClearDatatable()
             'To get all the data into DataTable
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             sConstr = ""
             rptViewer = New Microsoft.Reporting.WinForms.ReportViewer
@@ -1692,7 +1697,7 @@ lblExist:
             End With
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
@@ -1833,6 +1838,7 @@ lblExist:
         Catch ex As Exception
             objApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(objApp, objWb)
+            Throw
         End Try
 
     End Function

@@ -148,8 +148,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
         ' (headers), phase II (cell checks), phase III (database and cross-row checks), the
         ' reimport guard and the saves. A failing phase writes its errors to the ErrorList
         ' worksheet and stops before anything is saved. The Excel instance is created here,
-        ' outside the Try, and is released through gf_KillExcelProcess on the paths that open
-        ' the workbook.
+        ' outside the Try, and is released through gf_KillExcelProcess.
         Dim excelApp As New Excel.Application
         Dim excelCon As Excel.Workbook
         Dim excelWs As Excel.Worksheet
@@ -201,13 +200,14 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             intCount = 0
             ' A path that contains ".xls" anywhere, ".xlsx" included, is used as typed;
             ' otherwise ".xls" is appended. Example: C:\Data\setup becomes C:\Data\setup.xls.
-            ' The match is case-sensitive.
-            intCount = sExcelConFilePath.IndexOf(".xls")
+            ' The match ignores case.
+            intCount = sExcelConFilePath.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intCount = -1 Then sExcelConFilePath = sExcelConFilePath & ".xls"
 
             ' Check that the file to be open is not already being used.
             If clsExtended.gf_ValidateExcelFileIsOpen(sExcelConFilePath, sReturnString) = False Then
                 gclsError.gf_ErrorHandler(sReturnString, Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(excelApp, excelCon)
                 gf_ImportNTFSNotesCNV = False
                 Exit Function
             End If
@@ -390,6 +390,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                     gclsError.gf_ErrorHandler("Import failed.", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error, True)
                     ProgressBar.Value = 0
                     gf_ImportNTFSNotesCNV = False
+                    Exit Function
                 End If
 
 
@@ -725,7 +726,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                         'STANDARD CODE LIMIT TO 100 CHARACTERS
                                         If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Description")).Length > 100 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 2, "Template Conversion Description", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 2, "hundred (100)", sOriWorksheetName, "")
                                             pf_ImportNTFSNotesCNVExcelValidation = False
                                             blnValidated = False
 
@@ -1142,8 +1143,8 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                                  ByRef sFin_Notes_ConversionNotes_Code As String) As Boolean
         ' Looks for a template conversion in the current group that matches all five values
         ' exactly. On a hit it returns True and writes the key to
-        ' sFin_Notes_ConversionNotes_Code. On a miss or an exception, the output keeps its
-        ' earlier value, so the caller has to reset it first.
+        ' sFin_Notes_ConversionNotes_Code. On a miss, the output keeps its earlier value, so
+        ' the caller has to reset it first. An exception is passed on to the caller.
         Dim tDataSet As DataSet
         Dim sSQLCmd As String = ""
         Dim sConvRuleCode As String
@@ -1194,7 +1195,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             End With
 
         Catch ex As Exception
-            gf_ValidatedConversionNotes = False
+            Throw
 
         End Try
 
@@ -1212,7 +1213,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
         ' Returns True when, under the same rule code and description, a template conversion
         ' already has this code with another description. Example: stored CR01 / Sales with T1
         ' / Cash, and a sheet row CR01 / Sales with T1 / Bank, gives True. Records under other
-        ' rules are not considered. An exception returns False.
+        ' rules are not considered. An exception is passed on to the caller.
         Dim tDataSet As DataSet
         Dim sSQLCmd As String = ""
         Dim sConvRuleCode As String
@@ -1261,7 +1262,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             End With
 
         Catch ex As Exception
-            gf_ValidatedConversionNotesDuplicated = False
+            Throw
 
         End Try
 
@@ -1325,7 +1326,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             End With
 
         Catch ex As Exception
-            gf_ValidatedConversionNotesDescDuplicated = False
+            Throw
 
         End Try
 
@@ -1391,7 +1392,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             End With
 
         Catch ex As Exception
-            gf_ValidatedConversionNotesNotes = False
+            Throw
 
         End Try
 
@@ -1601,7 +1602,10 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             gf_ClearDatatable()
 
             'Initialize dataset for export BEFORE assigning dataset to report viewer
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             sReturnString = ""
 
@@ -1616,7 +1620,10 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
             ' This runs after the file is written. It sets the sheet name the import looks
             ' for, so a file exported here can be imported back.
-            gf_ChangeWorksheetName(strNTFSExportPath, sFileName)
+            If gf_ChangeWorksheetName(strNTFSExportPath, sFileName) = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             If clsExtended.gf_AuditTrialInsert(sFormName, strNTFSExportPath, sFileName, "", "", "", "", "", "", "", "", "", "", "", "Export", False, String.Empty) = False Then
                 gf_ExportTemplate = False
@@ -1817,6 +1824,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
         Dim xlSheet3 As Excel.Worksheet
 
         Try
+            gf_ChangeWorksheetName = True
             xlBook = xlApp.Workbooks.Open(strExportPath & "\" & strFileName & ".xls")
 
             xlSheet1 = xlBook.Sheets("Sheet1")
@@ -1871,10 +1879,12 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
             clsExtended.gf_KillExcelProcess(xlApp, xlBook)
 
         Catch ex As Exception
-            ' Excel is released on failure too. No message is shown from here, and the export
-            ' goes on to its audit step.
+            ' Excel is released on failure too. The error is shown and False is returned, so
+            ' the export stops before its audit step.
+            gf_ChangeWorksheetName = False
             xlApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(xlApp, xlBook)
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
 

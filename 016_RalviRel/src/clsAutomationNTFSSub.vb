@@ -135,7 +135,7 @@ Public Class clsAutomationNTFSSub
             ' Any path containing ".xls" is kept as typed, which includes ".xlsx". Only a path
             ' with no such text gets the extension added, for example "C:\data\cat" becomes
             ' "C:\data\cat.xls".
-            intPosition = sImportPath.IndexOf(".xls")
+            intPosition = sImportPath.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intPosition = -1 Then
                 sImportPath = sImportPath & ".xls"
             End If
@@ -144,6 +144,7 @@ Public Class clsAutomationNTFSSub
             If clsExtended.gf_ValidateExcelFileIsOpen(sImportPath, strErrorMsg) = False Then
                 gclsError.gf_ErrorHandler(strErrorMsg, MessageBoxButtons.OK, _
                                                       MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(pExcelApp, pExcelWorkbook)
                 gf_ImportNTFSCategory = False
                 Exit Try
             End If
@@ -1158,7 +1159,7 @@ Public Class clsAutomationNTFSSub
 
 
         Catch ex As Exception
-            gf_ValidatedNTFSSub = False
+            Throw
         End Try
     End Function
     ''' <summary>
@@ -1192,7 +1193,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSSubDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1227,7 +1228,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSSubDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1265,7 +1266,7 @@ Public Class clsAutomationNTFSSub
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSMainCat = False
+            Throw
         End Try
     End Function
     Private Function gf_ValidatedNTFSMaincatDuplicated(ByRef sCode As String, _
@@ -1296,7 +1297,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSMaincatDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1328,7 +1329,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSMainCatDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1400,7 +1401,7 @@ Public Class clsAutomationNTFSSub
 
 
         Catch ex As Exception
-            gf_ValidatedNTFSCatType = False
+            Throw
         End Try
     End Function
 
@@ -1432,7 +1433,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSTypeDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1464,7 +1465,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSTypeDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1820,7 +1821,10 @@ Public Class clsAutomationNTFSSub
             ' Clearing and refilling run on every export, so the template always reflects the
             ' database at the time of export.
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             strCompany = ""
             Dim rptInstance As New Microsoft.Reporting.WinForms.ReportViewer
@@ -1947,7 +1951,7 @@ Public Class clsAutomationNTFSSub
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
@@ -1996,9 +2000,10 @@ Public Class clsAutomationNTFSSub
             clsExtended.gf_KillExcelProcess(pExcelApp, pExcelWorkbook)
 
         Catch ex As Exception
-            ' Any failure while reshaping the template closes Excel without a message.
+            ' Any failure while reshaping the template closes Excel and is passed on to the caller.
             pExcelApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(pExcelApp, pExcelWorkbook)
+            Throw
 
         End Try
     End Function

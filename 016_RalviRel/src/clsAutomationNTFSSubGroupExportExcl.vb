@@ -151,7 +151,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
             intCharIndex = 0
             ' Looks for ".xls" anywhere in the path, so a name such as "book.xlsx" already
             ' contains it and is used unchanged.
-            intCharIndex = strFileName.IndexOf(".xls")
+            intCharIndex = strFileName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If intCharIndex = -1 Then
                 strFileName = strFileName & ".xls"
@@ -161,6 +161,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
             ' strActiveFileList holds the message shown.
             If clsExtended.gf_ValidateExcelFileIsOpen(strFileName, strActiveFileList) = False Then
                 gclsError.gf_ErrorHandler(strActiveFileList, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(iExcel, uWorkbook)
                 gf_ImportNTFSSubGroupExportExcl = False
                 Exit Function
             End If
@@ -294,6 +295,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                     gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                     ProgressBar.Value = 0
                     gf_ImportNTFSSubGroupExportExcl = False
+                    Exit Function
                 End If
 
                 ' gf_SaveRecord below reads Fin_Notes_Conversion_Code from each main row. Any
@@ -1088,8 +1090,8 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
     ''' <summary>
     ''' Returns True and sets sFin_Notes_Export_Excl_Code when this group already has an exclusion
-    ''' with exactly this code and description. When there is no match or an error occurs, it
-    ''' returns False and leaves the output untouched.
+    ''' with exactly this code and description. When there is no match, it returns False and
+    ''' leaves the output untouched; an error is passed on to the caller.
     ''' </summary>
     Private Function gf_ValidatedNTFSGrpExcl(ByRef sCode As String, ByRef sDesc As String, _
                                           ByRef sFin_Notes_Export_Excl_Code As String) As Boolean
@@ -1127,7 +1129,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
 
         Catch ex As Exception
-            gf_ValidatedNTFSGrpExcl = False
+            Throw
         End Try
     End Function
 
@@ -1167,7 +1169,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
 
         Catch ex As Exception
-            gf_ValidatedNTFSGrpExclDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1207,7 +1209,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
 
         Catch ex As Exception
-            gf_ValidatedNTFSGrpExclDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1547,6 +1549,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                 ' then inserted again from the sheet.
                 If gf_DeleteRecord(sFin_Notes_Export_Excl_Code, False) = False Then
                     clsConnection.gf_RollbackTrans()
+                    gf_SaveRecord = False
                     Exit Function
                 End If
                 sAction = "Update"
@@ -1798,7 +1801,10 @@ Public Class clsAutomationNTFSSubGroupExportExcl
             ' exports.
             Call gf_ClearDatatable()
 
-            Call gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             strCompanyName = ""
 
@@ -2002,13 +2008,14 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
     ''' <summary>
     ''' Opens the exported file in a separate Excel instance. It renames the three sheets, puts a
-    ''' title above each listing and saves. Errors only release the workbook.
+    ''' title above each listing and saves. Errors release the workbook and are passed on to the
+    ''' caller.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, ByRef strFileName As String) As Boolean
         Dim iExcel As New Excel.Application()
@@ -2068,6 +2075,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
         Catch ex As Exception
             iExcel.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(iExcel, uWorkbook)
+            Throw
         End Try
     End Function
 

@@ -139,9 +139,9 @@ Public Class clsAutomationNTFSSubGroupNature
             Dim iPos As Integer = 0
 
             ' Appends ".xls" only when the text contains ".xls" nowhere. The match is
-            ' case-sensitive and may be anywhere in the path: "C:\data\map" becomes
+            ' case-insensitive and may be anywhere in the path: "C:\data\map" becomes
             ' "C:\data\map.xls", while "map.xlsx" is left as it is.
-            iPos = lCellValue.IndexOf(".xls")
+            iPos = lCellValue.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iPos = -1 Then
                 lCellValue = lCellValue & (".xls")
             End If
@@ -149,6 +149,7 @@ Public Class clsAutomationNTFSSubGroupNature
             If gf_ValidateExcelFileIsOpen(lCellValue, sMsg) = False Then
                 gclsError.gf_ErrorHandler(sMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 blnIsImportOk = False
+                gf_KillExcelProcess(pExcelApp, pExcelWorkBook)
                 Return False
             Else
                 ' Keeps other applications' DDE requests from being served by this Excel instance
@@ -278,6 +279,7 @@ Public Class clsAutomationNTFSSubGroupNature
                             gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                             ProgressBar.Value = 0
                             blnIsImportOk = False
+                            Return False
                         End If
                         '-- Start Import Conversion Code
 
@@ -1233,13 +1235,13 @@ Public Class clsAutomationNTFSSubGroupNature
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSGrpNature = False
+            Throw
         End Try
     End Function
 
     ''' <summary>
     ''' True when the code is already stored in this group under a different description. A failing
-    ''' query returns False, the same as no conflict.
+    ''' query is passed on to the caller.
     ''' </summary>
     Private Function gf_ValidatedNTFSGrpNatureDuplicated(ByRef sCode As String, ByRef sDesc As String) As Boolean
 
@@ -1274,13 +1276,13 @@ Public Class clsAutomationNTFSSubGroupNature
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSGrpNatureDuplicated = False
+            Throw
         End Try
     End Function
 
     ''' <summary>
     ''' True when the description is already stored in this group under a different code. A failing
-    ''' query returns False.
+    ''' query is passed on to the caller.
     ''' </summary>
     Private Function gf_ValidatedNTFSGrpNatureDescDuplicated(ByRef sCode As String, ByRef sDesc As String) As Boolean
 
@@ -1315,7 +1317,7 @@ Public Class clsAutomationNTFSSubGroupNature
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSGrpNatureDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1480,6 +1482,7 @@ Public Class clsAutomationNTFSSubGroupNature
                 ' before the update. If that fails, the transaction is rolled back.
                 If gf_DeleteRecord(sFin_Notes_Export_Nature_Code, False) = False Then
                     clsConnection.gf_RollbackTrans()
+                    gf_SaveRecord = False
                     Exit Function
                 End If
 
@@ -1724,7 +1727,10 @@ Public Class clsAutomationNTFSSubGroupNature
             ' The export tables are class fields reused by each export. gf_ClearDatatable above
             ' empties them and rebuilds their columns, so rows from an earlier export do not
             ' accumulate.
-            Call gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             'For Report Viewer
             strSheetName = ""
@@ -1925,14 +1931,14 @@ Public Class clsAutomationNTFSSubGroupNature
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
 
     ''' <summary>
     ''' Reopens the exported file to rename and label its sheets, then saves it. Any error is
-    ''' caught, and Excel is shut down in either case.
+    ''' passed on to the caller, and Excel is shut down in either case.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, ByRef strFileName As String) As Boolean
 
@@ -1993,6 +1999,7 @@ Public Class clsAutomationNTFSSubGroupNature
         Catch ex As Exception
             pExcelAppClass.DisplayAlerts = False
             Call gf_KillExcelProcess(pExcelAppClass, pExcelWorkBook)
+            Throw
         End Try
     End Function
 

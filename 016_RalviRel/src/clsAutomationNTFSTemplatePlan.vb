@@ -101,12 +101,13 @@ Public Class clsAutomationNTFSTemplatePlan
             intCtr = 0
             ' IndexOf also matches ".xlsx", so such names are kept as they are. A name with no
             ' extension gets ".xls", for example "Pack" becomes "Pack.xls".
-            intCtr = sPathAndFile.IndexOf(".xls")
+            intCtr = sPathAndFile.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intCtr = -1 Then sPathAndFile = sPathAndFile & ".xls"
 
             'Check whether excel file is open
             If Not clsExtended.gf_ValidateExcelFileIsOpen(sPathAndFile, sErrorMsg) Then
                 gclsError.gf_ErrorHandler(sErrorMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(LExcel, LWb)
                 Return False
                 Exit Function
             End If
@@ -235,6 +236,7 @@ Public Class clsAutomationNTFSTemplatePlan
                 If Not clsExtended.gf_AuditTrialInsert(sFormName, sPathAndFile, "", "", "", "", "", "", "", "", "", "", "", "", _
                 "Import", True, "") Then
                     gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                    clsConnection.gf_RollbackTrans()
                     ProgressBar.Value = 0
                     Return False
                     Exit Function
@@ -677,8 +679,7 @@ Public Class clsAutomationNTFSTemplatePlan
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSTemplatePack = False
-            Exit Function
+            Throw
         End Try
 
     End Function
@@ -725,8 +726,7 @@ Public Class clsAutomationNTFSTemplatePlan
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSTemplatePackDuplicated = False
-            Exit Function
+            Throw
         End Try
 
     End Function
@@ -773,8 +773,7 @@ Public Class clsAutomationNTFSTemplatePlan
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSTemplatePackDescDuplicated = False
-            Exit Function
+            Throw
         End Try
 
     End Function
@@ -1040,7 +1039,9 @@ Public Class clsAutomationNTFSTemplatePlan
             End If
 
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                Return False
+            End If
 
             sCaption = ""
 
@@ -1160,7 +1161,7 @@ Public Class clsAutomationNTFSTemplatePlan
             End With
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
             Exit Function
 
@@ -1171,7 +1172,7 @@ Public Class clsAutomationNTFSTemplatePlan
     ''' <summary>
     ''' This expects the report output to contain Sheet1 with pack data and Sheet2 with the template
     ''' listing. Sheet1 gets the import sheet name so the file can be imported again. Any error
-    ''' closes Excel and is not reported.
+    ''' closes Excel and is passed on to the caller.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, _
                                             ByRef strFileName As String) As Boolean
@@ -1223,6 +1224,7 @@ Public Class clsAutomationNTFSTemplatePlan
         Catch ex As Exception
             LExcel.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(LExcel, LWb)
+            Throw
         End Try
     End Function
 

@@ -87,10 +87,10 @@ Public Class clsAutomationNTFSTranx
 
             '---------- Uplaod File Here ----------
             Dim intIndexOfFileExt As Integer = 0
-            ' strDefaultLoc is an Object holding the trimmed path, so IndexOf and &= are resolved
+            ' strDefaultLoc is an Object holding the trimmed path, so &= is resolved
             ' at run time. A path with no ".xls" gets it appended, so "C:\data\Book" becomes
             ' "C:\data\Book.xls". Any path containing ".xls", including ".xlsx", is used as typed.
-            intIndexOfFileExt = CType(strDefaultLoc, Object).IndexOf(".xls")
+            intIndexOfFileExt = strDefaultLoc.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intIndexOfFileExt = -1 Then
                 strDefaultLoc &= ".xls"
             End If
@@ -100,6 +100,7 @@ Public Class clsAutomationNTFSTranx
                 gclsError.gf_ErrorHandler(strMessage, _
                                             MessageBoxButtons.OK, _
                                             MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(objExcel, objWB)
                 gf_ImportNTFSTranx = False
                 Exit Function
             End If
@@ -1219,9 +1220,8 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            ' A failed query returns False and leaves the key "", which is the same result as no
-            ' match.
-            gf_ValidatedNTFSTranxSub = False
+            ' A failed query is passed on to the caller.
+            Throw
         End Try
     End Function
 
@@ -1258,8 +1258,8 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            ' A query error returns False, which is the same result as finding no clash.
-            gf_ValidatedNTFSTranxSubDuplicated = False
+            ' A query error is passed on to the caller.
+            Throw
         End Try
     End Function
 
@@ -1296,7 +1296,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSTranxSubDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1334,7 +1334,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSTranxMain = False
+            Throw
         End Try
     End Function
 
@@ -1370,7 +1370,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSTranxMainDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1406,7 +1406,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSTranxMainDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1475,7 +1475,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSSection = False
+            Throw
         End Try
     End Function
 
@@ -1511,7 +1511,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSSectionDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1547,7 +1547,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedNTFSSectionDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1981,7 +1981,10 @@ Public Class clsAutomationNTFSTranx
             ' columns A to L.
             gf_ClearDatatable()
 
-            Call gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             Dim strUnderlineItemProcess As String = CType("", String)
 
@@ -2109,7 +2112,7 @@ Public Class clsAutomationNTFSTranx
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
@@ -2149,6 +2152,7 @@ Public Class clsAutomationNTFSTranx
         Catch ex As Exception
             CType(objExcel, Excel._Application).DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(objExcel, objWB)
+            Throw
         End Try
     End Function
 #End Region

@@ -130,7 +130,7 @@ Public Class clsAutomationNTFSTranxCNV
 
             ' Validate Excel file to be imported
             intExtOpen = 0
-            intExtOpen = strDefaultLoc.IndexOf(".xls")
+            intExtOpen = strDefaultLoc.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intExtOpen = -1 Then
                 strDefaultLoc = strDefaultLoc & ".xls"
             End If
@@ -138,6 +138,7 @@ Public Class clsAutomationNTFSTranxCNV
 
             If gf_ValidateExcelFileIsOpen(strDefaultLocTemp, strErrMsg) = False Then
                 gclsError.gf_ErrorHandler(strErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gclsExtended.gf_KillExcelProcess(AppXL, WbXL)
                 gf_ImportNTFSSubTranxCNV = False
                 Exit Function
             End If
@@ -1153,7 +1154,10 @@ Public Class clsAutomationNTFSTranxCNV
 
             ' Create datatable to store Data
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             'Export process
             Dim strConditions As String = ""
@@ -1342,7 +1346,7 @@ Public Class clsAutomationNTFSTranxCNV
             End With
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
@@ -1409,6 +1413,7 @@ Public Class clsAutomationNTFSTranxCNV
         Catch ex As Exception
             objApp.DisplayAlerts = False
             gclsExtended.gf_KillExcelProcess(objApp, objWb)
+            Throw
         End Try
     End Function
 #End Region

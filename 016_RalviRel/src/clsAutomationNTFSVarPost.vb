@@ -114,15 +114,16 @@ Public Class clsAutomationNTFSVarPost
             gf_BuildImportDataTable(dtblNTFSVarPostMain, dtblNTFSVarPostDetail)
 
             ' ".xls" is appended only when the path contains no ".xls" anywhere, and the match
-            ' is case-sensitive. For example, "book" becomes "book.xls", while "book.xlsx" is
+            ' ignores case. For example, "book" becomes "book.xls", while "book.xlsx" is
             ' left as it is.
             Dim iPos As Integer = 0
-            iPos = sFilePath.IndexOf(".xls")
+            iPos = sFilePath.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iPos = -1 Then sFilePath &= ".xls"
 
             If FMergeBusiness.clsExtended.gf_ValidateExcelFileIsOpen(sFilePath, sErrLine) = False Then
                 GlobalModule.gclsError.gf_ErrorHandler(sErrLine, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
 
+                FMergeBusiness.clsExtended.gf_KillExcelProcess(xlApp, xlWkb)
                 bResult = False
                 Exit Function
             End If
@@ -1039,8 +1040,8 @@ Public Class clsAutomationNTFSVarPost
     ''' <summary>
     ''' Looks up the key of a stored setup by exact code and description in the current group,
     ''' and takes the first row if several match. The output parameter is left untouched when
-    ''' nothing is found, which is why the caller clears it for each row. An exception returns
-    ''' False.
+    ''' nothing is found, which is why the caller clears it for each row. An exception is passed
+    ''' on to the caller.
     ''' </summary>
     Private Function gf_ValidatedNTFSVarPosting(ByRef sCode As String, ByRef sDesc As String, ByRef sFin_Notes_MVarianceCode As String) As Boolean
         Try
@@ -1069,13 +1070,13 @@ Public Class clsAutomationNTFSVarPost
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSVarPosting = False
+            Throw
         End Try
     End Function
 
     ''' <summary>
     ''' Returns True when the code exists in the group with a different description. An
-    ''' exception returns False.
+    ''' exception is passed on to the caller.
     ''' </summary>
     Private Function gf_ValidatedNTFSVarPostingDuplicated(ByRef sCode As String, ByRef sDesc As String) As Boolean
         Try
@@ -1103,13 +1104,13 @@ Public Class clsAutomationNTFSVarPost
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSVarPostingDuplicated = False
+            Throw
         End Try
     End Function
 
     ''' <summary>
     ''' Returns True when the description exists in the group under a different code. An
-    ''' exception returns False.
+    ''' exception is passed on to the caller.
     ''' </summary>
     Private Function gf_ValidatedNTFSVarPostingDescDuplicated(ByRef sCode As String, ByRef sDesc As String) As Boolean
         Try
@@ -1137,7 +1138,7 @@ Public Class clsAutomationNTFSVarPost
             End With
 
         Catch ex As Exception
-            gf_ValidatedNTFSVarPostingDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1286,7 +1287,7 @@ Public Class clsAutomationNTFSVarPost
                                 Exit Function
                             End If
 
-                            strSPName = "Finproc_M_NotesV2_Journal_Setup_MainUpdate"
+                            strSPName = "Finproc_M_NotesV2_VariancePost_MainUpdate"
 
                             sFinNotesMVarianceCodeRet = New SqlClient.SqlParameter("@Fin_Notes_MVarianceCode", SqlDbType.Int)
                             sFinNotesMVarianceCodeRet.Value = sChk
@@ -1484,7 +1485,10 @@ Public Class clsAutomationNTFSVarPost
             gf_ClearDatatable()
 
             'Retrieve Variance Posting 
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             Dim sCondition As String = ""
 
@@ -1867,7 +1871,7 @@ Public Class clsAutomationNTFSVarPost
             End With
 
         Catch ex As Exception
-            GlobalModule.gclsError.gf_ErrorHandler(ex, False)
+            GlobalModule.gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
@@ -1876,7 +1880,7 @@ Public Class clsAutomationNTFSVarPost
     ''' <summary>
     ''' Expects the report output to hold sheets Sheet1 to Sheet7. Sheet1 is renamed to the
     ''' import sheet name, so a filled-in template can be imported as it is. Any failure is
-    ''' swallowed, and the function returns False.
+    ''' passed on to the caller after Excel is closed.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, ByRef strFileName As String) As Boolean
 
@@ -1985,6 +1989,7 @@ Public Class clsAutomationNTFSVarPost
         Catch ex As Exception
             xlApp.DisplayAlerts = False
             FMergeBusiness.clsExtended.gf_KillExcelProcess(xlApp, xlWkb)
+            Throw
         End Try
 
     End Function

@@ -162,13 +162,14 @@ Public Class clsAutomationOCITranx
 
             lindex = 0
             'Check for .xls electronic file
-            lindex = strFilePath.IndexOf(".xls")
+            lindex = strFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If (lindex = -1) Then
                 strFilePath = strFilePath & ".xls"
             End If
 
             If clsExtended.gf_ValidateExcelFileIsOpen(strFilePath, strDefaultFileName) = False Then
                 gclsError.gf_ErrorHandler(strDefaultFileName, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(xlApp, xlWb)
                 gf_ImportOCITranx = False
                 Exit Function
             End If
@@ -266,7 +267,11 @@ Public Class clsAutomationOCITranx
             ' of the same file; it also fills the three staging tables. It passes code,
             ' description and type cells to Trim directly, so it relies on the first pass
             ' having rejected blank ones; a DBNull there would fail conversion.
-            gf_ValidatedImportOCITranxExcel(dsOri, ldtError, dtblOtherCategory, dtblOtherSubCategory, dtblOtherSubCategoryDetail, strAddOCITranxWSName)
+            If gf_ValidatedImportOCITranxExcel(dsOri, ldtError, dtblOtherCategory, dtblOtherSubCategory, dtblOtherSubCategoryDetail, strAddOCITranxWSName) = False AndAlso ldtError.Rows.Count = 0 Then
+                ProgressBar.Value = 0
+                gf_ImportOCITranx = False
+                Exit Function
+            End If
             ProgressBar.Increment(28)
             System.Windows.Forms.Application.DoEvents()
             If ldtError.Rows.Count > 0 Then
@@ -311,6 +316,7 @@ Public Class clsAutomationOCITranx
             'NOTE: For other import processing, this block should be only execute once if the action is not importing line by line StrExcelFileName
             If clsExtended.gf_AuditTrialInsert(sFormName, strFilePath, "", "", "", "", "", "", "", "", "", "", "", "", "Import", True) = False Then
                 gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsConnection.gf_RollbackTrans()
                 ProgressBar.Value = 0
                 gf_ImportOCITranx = False
                 Exit Function
@@ -891,7 +897,7 @@ Public Class clsAutomationOCITranx
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_ValidatedImportOCITranxExcel = False
         End Try
     End Function
@@ -931,7 +937,7 @@ Public Class clsAutomationOCITranx
             End With
 
         Catch ex As Exception
-            gf_ValidatedOCIMainTranx = False
+            Throw
         End Try
 
     End Function
@@ -968,7 +974,7 @@ Public Class clsAutomationOCITranx
 
 
         Catch ex As Exception
-            gf_ValidatedOCIMainTranxDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1004,7 +1010,7 @@ Public Class clsAutomationOCITranx
 
 
         Catch ex As Exception
-            gf_ValidatedOCIMainTranxDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1099,7 +1105,7 @@ Public Class clsAutomationOCITranx
 
 
         Catch ex As Exception
-            gf_ValidatedOCISubTranx = False
+            Throw
         End Try
     End Function
 
@@ -1135,7 +1141,7 @@ Public Class clsAutomationOCITranx
 
 
         Catch ex As Exception
-            gf_ValidatedOCISubTranxDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1171,7 +1177,7 @@ Public Class clsAutomationOCITranx
 
 
         Catch ex As Exception
-            gf_ValidatedOCISubTranxDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1443,7 +1449,10 @@ Public Class clsAutomationOCITranx
                                         ' code only.
                                         sqlParmFin_OtherSubCategoryCode.Value = dr(j).Item("Fin_OtherSubCategoryCode")
                                         sqlParmFin_COAHeadCode.Value = dr(j).Item("Fin_COA_Code")
-                                        clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sqlSaveActualProcess, sqlParmFin_OtherSubCategoryCode, sqlParmFin_COAHeadCode)
+                                        If clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sqlSaveActualProcess, sqlParmFin_OtherSubCategoryCode, sqlParmFin_COAHeadCode) = 0 Then
+                                            gf_SaveOCISubTranx = False
+                                            Exit Function
+                                        End If
                                     End If
                                 Next
                             End If
@@ -1508,7 +1517,10 @@ Public Class clsAutomationOCITranx
             End If
             'Clear all datatable
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
             strWhereClause = ""
             rpVwr = New Microsoft.Reporting.WinForms.ReportViewer
             strReportFileName = "OCITranxAutomation.rdlc"
@@ -1679,7 +1691,7 @@ Public Class clsAutomationOCITranx
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
 
 
@@ -1744,6 +1756,7 @@ Public Class clsAutomationOCITranx
         Catch ex As Exception
             xlApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(xlApp, xlWb)
+            Throw
         End Try
     End Function
 

@@ -179,7 +179,7 @@ Public Class clsAutomationRJESetup
             Dim iPos As Integer = 0
             ' Any path that does not contain ".xls" gets it appended, so "C:\Data\RJE" becomes
             ' "C:\Data\RJE.xls". A ".xlsx" path already contains ".xls" and is left as it is.
-            iPos = strExcelPath.IndexOf(".xls")
+            iPos = strExcelPath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iPos = -1 Then
                 strExcelPath = strExcelPath & ".xls"
@@ -188,6 +188,7 @@ Public Class clsAutomationRJESetup
             ' The import stops with the message in sErrorMsg before Interop touches the file.
             If clsExtended.gf_ValidateExcelFileIsOpen(strExcelPath, sErrorMsg) = False Then
                 gclsError.gf_ErrorHandler(sErrorMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(objExcel, objWB)
                 gf_ImportRJESetup = False
                 Exit Function
             End If
@@ -1741,6 +1742,7 @@ Public Class clsAutomationRJESetup
                     For iCount = 0 To .Rows.Count - 1
 
                         sOldCode = clsExtended.IsDBStrNull(.Rows(iCount)("Fin_RJE_Setup_Code"))
+                        sOldCodeText = ""
 
                         ' An empty key means the row matched no existing setup by code and
                         ' description during validation, so it is inserted; otherwise the
@@ -1972,7 +1974,10 @@ Public Class clsAutomationRJESetup
                         spSpecifyBal.Value = 0
                     End If
 
-                    clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sSPName, spFin_RJE_Setup_Code, spFin_COA_Code, spDrContraCode, spCrContraCode, spSpecifyBal)
+                    If clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sSPName, spFin_RJE_Setup_Code, spFin_COA_Code, spDrContraCode, spCrContraCode, spSpecifyBal) = 0 Then
+                        pf_SaveRJESetupDetail = False
+                        Exit Function
+                    End If
                 Next
             End If
         Catch ex As Exception
@@ -2033,7 +2038,10 @@ Public Class clsAutomationRJESetup
             ' The export tables are class fields reused by every export. Rows and columns are
             ' cleared and rebuilt first, or a second export would repeat rows.
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
             strFullPath = ""
 
             rptViewer = New ReportViewer
@@ -2199,7 +2207,7 @@ Public Class clsAutomationRJESetup
                 End If
             End With
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
@@ -2280,6 +2288,7 @@ Public Class clsAutomationRJESetup
             objExcel.DisplayAlerts = False
             'Dispose objects
             clsExtended.gf_KillExcelProcess(objExcel, objWB)
+            Throw
         End Try
     End Function
 

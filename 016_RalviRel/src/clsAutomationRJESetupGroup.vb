@@ -140,9 +140,9 @@ Public Class clsAutomationRJESetupGroup
             blnValidateRJESetupGroupDetailSheet = False
 
             Dim iFindDot As Integer = 0
-            ' The match is case-sensitive and can be anywhere in the path. ".xlsx" also counts as
+            ' The match ignores case and can be anywhere in the path. ".xlsx" also counts as
             ' found, and any other path gets ".xls" appended.
-            iFindDot = strFilePath.IndexOf(".xls")
+            iFindDot = strFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iFindDot = -1 Then
                 strFilePath = strFilePath + ".xls"
@@ -152,6 +152,7 @@ Public Class clsAutomationRJESetupGroup
             ' with the user's session.
             If clsExtended.gf_ValidateExcelFileIsOpen(strFilePath, sValue) = False Then
                 gclsError.gf_ErrorHandler(sValue, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(lExcelApp, lWorkbook)
                 Return False
             End If
 
@@ -556,7 +557,7 @@ Public Class clsAutomationRJESetupGroup
                                     pf_ImportRJEFirstTwoColExcelValidation = False
                                 End If
 
-                                strToCheckChar = Trim(.Rows(iRowIndex)("RJEGroupDesc").ToString()).Substring(0, 1)
+                                strToCheckChar = .Rows(iRowIndex)("RJEGroupDesc").ToString().Substring(0, 1)
                                 If strToCheckChar = " " Then
                                     pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "B", (CInt(iRowIndex) + 1).ToString, sOriWsName, 2, "RJE Setup Grouping Description")
                                     pf_ImportRJEFirstTwoColExcelValidation = False
@@ -1390,8 +1391,10 @@ Public Class clsAutomationRJESetupGroup
                     'RJE Setup Code
                     prmFinSetupCode.Value = Trim(FMergeBusiness.clsExtended.IsDBStrNull(rowExistMain(iRowIndex)("Fin_RJE_Setup_Code")))
 
-                    FMergeBusiness.clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sSQL, New SqlParameter() _
-                                                                           {prmFinGroupCode, prmFinSetupCode})
+                    If FMergeBusiness.clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sSQL, New SqlParameter() _
+                                                                           {prmFinGroupCode, prmFinSetupCode}) = 0 Then
+                        Return False
+                    End If
                 Next
             End If
 
@@ -1455,7 +1458,9 @@ Public Class clsAutomationRJESetupGroup
             ' The export tables are class-level and reused across exports. This call empties them
             ' and rebuilds their columns, and it must run before they are filled by column name.
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                Return False
+            End If
 
             sValue = ""
 
@@ -1641,7 +1646,7 @@ Public Class clsAutomationRJESetupGroup
             End If
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
@@ -1718,7 +1723,7 @@ Public Class clsAutomationRJESetupGroup
         Catch ex As Exception
             lExcelApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(lExcelApp, lWorkbook)
-            Exit Function
+            Throw
         End Try
     End Function
 

@@ -107,7 +107,7 @@ Public Class clsAutomationSOCIETranx
             Dim iTemp As Integer = 0
             ' Any path already containing ".xls", including ".xlsx", is left as it is.
             ' Otherwise ".xls" is appended, so "C:\Temp\Book" becomes "C:\Temp\Book.xls".
-            iTemp = txtDefaultLocDummy.IndexOf(".xls")
+            iTemp = txtDefaultLocDummy.ToString.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iTemp = -1 Then
                 txtDefaultLocDummy &= ".xls"
@@ -117,6 +117,7 @@ Public Class clsAutomationSOCIETranx
             ' the message shown.
             If gf_ValidateExcelFileIsOpen(txtDefaultLocDummy, sErrFormat) = False Then
                 gclsError.gf_ErrorHandler(sErrFormat, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gf_KillExcelProcess(xlApp, xlWB)
                 gf_ImportSOCIETranx = False
                 Exit Function
             End If
@@ -793,25 +794,29 @@ Public Class clsAutomationSOCIETranx
 
                                     If sFin_SOCIE_Tranx_Sub_Code = "" Then
                                         drblTranxSubAfterInsert = dtblSOCIETranxSub.NewRow
-                                        drblTranxSubAfterInsert.Item("Code") = sCode
-                                        drblTranxSubAfterInsert.Item("Description") = sDesc
+                                        drblTranxSubAfterInsert.Item("Code") = Trim(.Rows(iColCount).Item("Code"))
+                                        drblTranxSubAfterInsert.Item("Description") = Trim(.Rows(iColCount).Item("Description"))
                                         drblTranxSubAfterInsert.Item("Fin_SOCIE_Tranx_Main_Code") = sSOCIE_Tranx_Main_Code
-                                        drblTranxSubAfterInsert.Item("TranxMainCode") = sTranxMainCode
+                                        drblTranxSubAfterInsert.Item("TranxMainCode") = Trim(.Rows(iColCount).Item("TranxMainCode"))
                                         drblTranxSubAfterInsert.Item("RptBlankRow") = sTranxRptBlankRowVal
                                         dtblSOCIETranxSub.Rows.Add(drblTranxSubAfterInsert)
                                     End If
 
                                     If sSOCIE_Tranx_Main_Code = "" Then
-                                        ' A new main is queued only once per code, description
-                                        ' and type, so several sub rows under the same new
-                                        ' main produce a single insert.
-                                        drDtblTranxMain = dtblSOCIETranxMain.Select("Code = '" & sTranxMainCode & "' AND Description = '" & sTranxMain & "' AND Fin_SOCIE_TranxType_Code = '" & sFin_SOCIE_TranxType_Code & "'")
+                                        ' A new main is queued only once per code and
+                                        ' description, so several sub rows under the same new
+                                        ' main produce a single insert. A different type for
+                                        ' a main already queued is reported in column E.
+                                        drDtblTranxMain = dtblSOCIETranxMain.Select("Code = '" & sTranxMainCode & "' AND Description = '" & sTranxMain & "'")
                                         If drDtblTranxMain.Length = 0 Then
                                             drblTranxMainAfterInsert = dtblSOCIETranxMain.NewRow
-                                            drblTranxMainAfterInsert.Item("Code") = sTranxMainCode
-                                            drblTranxMainAfterInsert.Item("Description") = sTranxMain
+                                            drblTranxMainAfterInsert.Item("Code") = Trim(.Rows(iColCount).Item("TranxMainCode"))
+                                            drblTranxMainAfterInsert.Item("Description") = Trim(.Rows(iColCount).Item("TranxMain"))
                                             drblTranxMainAfterInsert.Item("Fin_SOCIE_TranxType_Code") = sFin_SOCIE_TranxType_Code
                                             dtblSOCIETranxMain.Rows.Add(drblTranxMainAfterInsert)
+                                        ElseIf IsDBStrNull(drDtblTranxMain(0).Item("Fin_SOCIE_TranxType_Code")) <> sFin_SOCIE_TranxType_Code Then
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", iColCount + 1, 9, "The same SOCIE transaction main is defined with a different SOCIE transaction type")
+                                            gf_ValidatedImportSOCIETranxExcel = False
                                         End If
                                     End If
                                 End If
@@ -870,8 +875,8 @@ Public Class clsAutomationSOCIETranx
                 End If
             End With
         Catch ex As Exception
-            ' Any exception reads as no match, and the caller then treats the sub as new.
-            gf_ValidatedSOCIETranxSub = False
+            ' Any exception is passed on to the caller.
+            Throw
         End Try
     End Function
 
@@ -909,7 +914,7 @@ Public Class clsAutomationSOCIETranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedSOCIETranxSubDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -947,7 +952,7 @@ Public Class clsAutomationSOCIETranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedSOCIETranxSubDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -990,7 +995,7 @@ Public Class clsAutomationSOCIETranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedSOCIETranxMain = False
+            Throw
         End Try
     End Function
 
@@ -1027,7 +1032,7 @@ Public Class clsAutomationSOCIETranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedSOCIETranxMainDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1064,7 +1069,7 @@ Public Class clsAutomationSOCIETranx
                 End If
             End With
         Catch ex As Exception
-            gf_ValidatedSOCIETranxMainDescDuplicated = False
+            Throw
         End Try
     End Function
 
@@ -1357,7 +1362,10 @@ Public Class clsAutomationSOCIETranx
             ' columns that gf_InitializeExportDataTable fills by name.
             gf_ClearDatatable()
             'Initialize the datatable
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             'Create new report
             sHeaderName = ""
@@ -1497,7 +1505,7 @@ Public Class clsAutomationSOCIETranx
             End With
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
@@ -1564,6 +1572,7 @@ Public Class clsAutomationSOCIETranx
             ' If anything failed above then kill the excel process
             xlApp.DisplayAlerts = False
             gf_KillExcelProcess(xlApp, xlWorkBook)
+            Throw
         End Try
     End Function
 #End Region

@@ -204,9 +204,9 @@ Public Class clsAutomationSOCIESub
             '===================================================================================
             Dim iPosS As Integer = 0
 
-            ' IndexOf is case-sensitive and matches anywhere in the path. So "book.xlsx" counts as
+            ' The match ignores case and is anywhere in the path. So "book.xlsx" counts as
             ' already having an extension, and ".xls" is appended only when the text is absent.
-            iPosS = sPathName.IndexOf(".xls")
+            iPosS = sPathName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iPosS = -1 Then
                 sPathName = sPathName & ".xls"
             End If
@@ -215,6 +215,7 @@ Public Class clsAutomationSOCIESub
             ' shown to the user.
             If Not clsExtended.gf_ValidateExcelFileIsOpen(sPathName, strValidate) Then
                 gclsError.gf_ErrorHandler(strValidate, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(exclApp, exclWorkBook)
                 gf_ImportSOCIECategory = False
                 Exit Function
             End If
@@ -1636,7 +1637,10 @@ Public Class clsAutomationSOCIESub
             Call gf_ClearDatatable()
 
             '*call Initialize DataTable
-            Call gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             ' The tables are cleared and rebuilt before the report runs, so a second export never
             ' repeats the rows of the first.
@@ -1836,7 +1840,7 @@ Public Class clsAutomationSOCIESub
             End With
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
@@ -1914,6 +1918,7 @@ Public Class clsAutomationSOCIESub
             ' The error path also turns off alerts so ending the process cannot stop on a save
             ' prompt.
             clsExtended.gf_KillExcelProcess(lExcelApp, lExcelWorkBook)
+            Throw
         End Try
 
 

@@ -107,13 +107,14 @@ Public Class clsAutomationSOPLInvtAdj
 
             'Check whether excel file extension is entered, if not, add as xls
             Dim intChar As Integer = 0
-            intChar = strExcelFileName.IndexOf(".xls")
+            intChar = strExcelFileName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intChar = -1 Then
                 strExcelFileName = strExcelFileName & ".xls"
             End If
 
             If gf_ValidateExcelFileIsOpen(strExcelFileName, ls) = False Then
                 gclsError.gf_ErrorHandler(ls, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gf_KillExcelProcess(xlsapp, xlsWbk)
                 gf_ImportSOPLInvtAdjSetup = False
                 Exit Try
             End If
@@ -1034,7 +1035,10 @@ Public Class clsAutomationSOPLInvtAdj
             End If
 
             gf_ClearDatatable()
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             dsADO = ""
             rptRP = New ReportViewer
@@ -1211,6 +1215,7 @@ Public Class clsAutomationSOPLInvtAdj
         Catch ex As Exception
             xlsapp.DisplayAlerts = False
             gf_KillExcelProcess(xlsapp, xlsWbk)
+            Throw
         End Try
     End Function
 

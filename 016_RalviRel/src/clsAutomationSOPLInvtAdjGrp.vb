@@ -139,7 +139,7 @@ Public Class clsAutomationSOPLInvtAdjGrp
             iIndex = 0
             ' A path that already contains ".xls" anywhere, ".xlsx" included, is left unchanged.
             ' Any other path gets ".xls" appended.
-            iIndex = strFileName.IndexOf(".xls")
+            iIndex = strFileName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iIndex = -1 Then
                 strFileName = strFileName & ".xls"
@@ -148,6 +148,7 @@ Public Class clsAutomationSOPLInvtAdjGrp
             '   Validate file name is being opened
             If gf_ValidateExcelFileIsOpen(strFileName, strErrorMsg) = False Then
                 gclsError.gf_ErrorHandler(strErrorMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                Call gf_KillExcelProcess(objApp, objBook)
                 gf_ImportInvtAdjGrp = False
                 Exit Function
             End If
@@ -1354,7 +1355,10 @@ Public Class clsAutomationSOPLInvtAdjGrp
             ' and their columns rebuilt before each export.
             Call gf_ClearDatatable()
 
-            Call gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             pStrGroupDesc = ""
 
@@ -1542,7 +1546,7 @@ Public Class clsAutomationSOPLInvtAdjGrp
 
         Catch ex As Exception
 
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
 
             gf_InitializeExportDataTable = False
 
@@ -1616,6 +1620,7 @@ Public Class clsAutomationSOPLInvtAdjGrp
 
             'To clean up or garbage collecter
             Call gf_KillExcelProcess(objApp, objBook)
+            Throw
         End Try
     End Function
 

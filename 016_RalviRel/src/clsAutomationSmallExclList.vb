@@ -157,10 +157,9 @@ Public Class clsAutomationSmallExclList
 
             Dim iLenghtOfExcelFileName As Integer = 0
 
-            ' IndexOf is case-sensitive and searches the whole path. "C:\Data\List" becomes
-            ' "C:\Data\List.xls", "C:\Data\List.xlsx" is left as it is, and "C:\Data\LIST.XLS"
-            ' becomes "C:\Data\LIST.XLS.xls".
-            iLenghtOfExcelFileName = strDefaultLocation.IndexOf(".xls")
+            ' IndexOf ignores case and searches the whole path. "C:\Data\List" becomes
+            ' "C:\Data\List.xls"; "C:\Data\List.xlsx" and "C:\Data\LIST.XLS" are left as they are.
+            iLenghtOfExcelFileName = strDefaultLocation.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
 
             If iLenghtOfExcelFileName = -1 Then
                 strDefaultLocation = strDefaultLocation & ".xls"
@@ -168,6 +167,7 @@ Public Class clsAutomationSmallExclList
 
             If Not clsExtended.gf_ValidateExcelFileIsOpen(strDefaultLocation, sStrErr) Then
                 gclsError.gf_ErrorHandler(sStrErr, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                clsExtended.gf_KillExcelProcess(xlApp, xlWb)
                 gf_ImportSmallBalExclListSetup = False
                 Exit Function
             End If
@@ -1999,7 +1999,10 @@ Public Class clsAutomationSmallExclList
             ' For Export, clear first
             gf_ClearDatatable()
 
-            gf_InitializeExportDataTable()
+            If gf_InitializeExportDataTable() = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             sOutput = ""
 
@@ -2271,7 +2274,7 @@ Public Class clsAutomationSmallExclList
             End With
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
@@ -2363,6 +2366,7 @@ Public Class clsAutomationSmallExclList
         Catch ex As Exception
             xlApp.DisplayAlerts = False
             clsExtended.gf_KillExcelProcess(xlApp, xlWb)
+            Throw
         End Try
     End Function
 #End Region

@@ -138,7 +138,7 @@ Public Class clsAutomationXBRLCat
 
             'check whether xls already included in the txtDefaultLoc
             intIndex = 0
-            intIndex = strPath.IndexOf(".xls")
+            intIndex = strPath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intIndex = -1 Then
                 strPath &= ".xls"
             End If
@@ -146,6 +146,7 @@ Public Class clsAutomationXBRLCat
             'Validate if XL files is opened
             If Not gf_ValidateExcelFileIsOpen(strPath, strErrMsg) Then
                 gclsError.gf_ErrorHandler(strErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
+                gf_KillExcelProcess(lXLApp, lXLWorkbook)
                 gf_ImportXBRLCategory = False
                 Exit Function
             End If
@@ -1597,7 +1598,10 @@ Public Class clsAutomationXBRLCat
 
             gf_ClearDatatable()
 
-            gf_InitializeExportDataTable(chkWithRecord, cboXBRLSet)
+            If gf_InitializeExportDataTable(chkWithRecord, cboXBRLSet) = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             'ExcelExport
             Dim strError As String = ""
@@ -1718,7 +1722,7 @@ Public Class clsAutomationXBRLCat
 
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
@@ -1768,6 +1772,7 @@ Public Class clsAutomationXBRLCat
         Catch ex As Exception
             lXLApp.DisplayAlerts = False
             gf_KillExcelProcess(lXLApp, lXLWorkbook)
+            Throw
         End Try
 
     End Function

@@ -146,9 +146,9 @@ Partial Public Class clsAutomationXBRLNotes
             'Check for .xls extension
             Dim iIndexFound As Integer = 0
             ' Any path that already contains ".xls" is left as it is, including ".xlsx". The match
-            ' is case-sensitive, so "Book.XLS" becomes "Book.XLS.xls" and "Notes" becomes
+            ' ignores case, so "Book.XLS" is kept and "Notes" becomes
             ' "Notes.xls".
-            iIndexFound = txtFilePath.IndexOf(".xls")
+            iIndexFound = txtFilePath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If iIndexFound = -1 Then
                 txtFilePath = txtFilePath & ".xls"
             End If
@@ -157,6 +157,7 @@ Partial Public Class clsAutomationXBRLNotes
             If clsExtended.gf_ValidateExcelFileIsOpen(txtFilePath, lstrFilePath) = False Then
                 'If file is open
                 gclsError.gf_ErrorHandler(lstrFilePath, , , True)
+                clsExtended.gf_KillExcelProcess(objExcelApp, objExcelWorkbook)
                 lblnOutput = False
                 Exit Try
             End If
@@ -314,15 +315,15 @@ Partial Public Class clsAutomationXBRLNotes
             Windows.Forms.Application.DoEvents()
 
             dtblImportError.Rows.Clear()
-            gf_ValidatedImportXBRLNotesLinkageExcel(lstrImportCodeXBRLLinkageSetCode, dsMain, dtblImportError, dtblMain, dtblMainCaptionElement, dtblMainCaption, strAddXBRLTaxonomyNotesLinkageWSName)
+            Dim blnValidated As Boolean = gf_ValidatedImportXBRLNotesLinkageExcel(lstrImportCodeXBRLLinkageSetCode, dsMain, dtblImportError, dtblMain, dtblMainCaptionElement, dtblMainCaption, strAddXBRLTaxonomyNotesLinkageWSName)
             ProgressBar.Increment(10)
             Windows.Forms.Application.DoEvents()
 
-            gf_ValidatedImportXBRLExceptionColExcel(lstrImportCodeXBRLLinkageSetCode, "6,7", dsCaption, True, dtblImportError, dtblMain, dtblMainCaption, dtblXBRLLinkageMain, strAddXBRLTaxonomyNotesLinkageWSName, strAddXBRLExceptionCatWSName)
+            blnValidated = gf_ValidatedImportXBRLExceptionColExcel(lstrImportCodeXBRLLinkageSetCode, "6,7", dsCaption, True, dtblImportError, dtblMain, dtblMainCaption, dtblXBRLLinkageMain, strAddXBRLTaxonomyNotesLinkageWSName, strAddXBRLExceptionCatWSName) And blnValidated
             ProgressBar.Increment(10)
             Windows.Forms.Application.DoEvents()
 
-            pclsAutomationXBRLCOA.gf_ValidatedImportXBRLExceptionRowExcel(lstrImportCodeXBRLLinkageSetCode, "6,7", dsCaptionElement, dtblImportError, dtblMain, dtblXBRLLinkageSubCat, strAddXBRLTaxonomyNotesLinkageWSName, strAddXBRLExceptionElementWSName)
+            blnValidated = pclsAutomationXBRLCOA.gf_ValidatedImportXBRLExceptionRowExcel(lstrImportCodeXBRLLinkageSetCode, "6,7", dsCaptionElement, dtblImportError, dtblMain, dtblXBRLLinkageSubCat, strAddXBRLTaxonomyNotesLinkageWSName, strAddXBRLExceptionElementWSName) And blnValidated
             ProgressBar.Increment(8)
             Windows.Forms.Application.DoEvents()
 
@@ -331,6 +332,13 @@ Partial Public Class clsAutomationXBRLNotes
             If dtblImportError.Rows.Count > 0 Then
                 pclsAutomationEntReference.gf_ExportErrorWorkSheet(txtFilePath, dtblImportError, strErrorWsNme, strAddXBRLTaxonomyNotesLinkageWSName)
                 gclsError.gf_ErrorHandler("Import failed. Please refer to """ & strErrorWsNme & """ worksheet for more information", , , True)
+                ProgressBar.Value = 0
+                lblnOutput = False
+                Exit Try
+            End If
+
+            If Not blnValidated Then
+                gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
                 lblnOutput = False
                 Exit Try

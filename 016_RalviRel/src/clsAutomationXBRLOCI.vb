@@ -129,7 +129,7 @@ Public Class clsAutomationXBRLOCI
             ' A path without ".xls" gets it appended, so "C:\Data\Book" becomes
             ' "C:\Data\Book.xls". Any path already containing ".xls", ".xlsx" included, is kept as
             ' typed.
-            nPosition = sOriPath.IndexOf(".xls")
+            nPosition = sOriPath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If nPosition = -1 Then
                 sOriPath = sOriPath & ".xls"
             End If
@@ -137,6 +137,7 @@ Public Class clsAutomationXBRLOCI
             ' a file that is already open stops the import here.
             If FMergeBusiness.clsExtended.gf_ValidateExcelFileIsOpen(sOriPath, sErrMsg) = False Then
                 GlobalModule.gclsError.gf_ErrorHandler(sErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                FMergeBusiness.clsExtended.gf_KillExcelProcess(app, wkb)
                 gf_ImportXBRLLinkageOCI = False
                 Exit Function
             End If
@@ -261,14 +262,14 @@ Public Class clsAutomationXBRLOCI
             tblErrLog.Rows.Clear()
             ' The OCI sheet must be validated before the exception sheet, because the exception
             ' check receives dtXBRLLinkageOCIMain as filled here.
-            Call gf_ValidatedImportXBRLOCILinkageExcel(sFin_XBRL_Set_Code, dtsAddXBRLTaxonomyOCILinkageExcel, tblErrLog, dtXBRLLinkageOCIMain, dtXBRLLinkageOCI, strAddXBRLTaxonomyOCILinkageWSName)
+            Dim blnValidated As Boolean = gf_ValidatedImportXBRLOCILinkageExcel(sFin_XBRL_Set_Code, dtsAddXBRLTaxonomyOCILinkageExcel, tblErrLog, dtXBRLLinkageOCIMain, dtXBRLLinkageOCI, strAddXBRLTaxonomyOCILinkageWSName)
 
             ProgressBar.Increment(15)
             Application.DoEvents()
 
             ' This "3" is the same value passed to gf_ValidatedObreRixSource and matched by
             ' ParameterID IN (3) in the export query; keep them equal.
-            Call pclsAutomationXBRLCOA.gf_ValidatedImportXBRLExceptionRowExcel(sFin_XBRL_Set_Code, "3", dtsAddXBRLExceptionElementExcel, tblErrLog, dtXBRLLinkageOCIMain, dtXBRLLinkageExceptionRow, strAddXBRLTaxonomyOCILinkageWSName, strAddXBRLExceptionElementWSName)
+            blnValidated = pclsAutomationXBRLCOA.gf_ValidatedImportXBRLExceptionRowExcel(sFin_XBRL_Set_Code, "3", dtsAddXBRLExceptionElementExcel, tblErrLog, dtXBRLLinkageOCIMain, dtXBRLLinkageExceptionRow, strAddXBRLTaxonomyOCILinkageWSName, strAddXBRLExceptionElementWSName) And blnValidated
 
             ProgressBar.Increment(13)
             Application.DoEvents()
@@ -276,6 +277,13 @@ Public Class clsAutomationXBRLOCI
             If tblErrLog.Rows.Count > 0 Then
                 pclsAutomationEntReference.gf_ExportErrorWorkSheet(sOriPath, tblErrLog, strErrorWsNme, strAddXBRLTaxonomyOCILinkageWSName)
                 GlobalModule.gclsError.gf_ErrorHandler("Import failed. Please refer to """ & strErrorWsNme & """ worksheet for more information", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                ProgressBar.Value = 0
+                gf_ImportXBRLLinkageOCI = False
+                Exit Function
+            End If
+
+            If Not blnValidated Then
+                GlobalModule.gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
                 gf_ImportXBRLLinkageOCI = False
                 Exit Function
@@ -317,6 +325,7 @@ Public Class clsAutomationXBRLOCI
             If FMergeBusiness.clsExtended.gf_AuditTrialInsert(sFormName, sOriPath, "", "", "", "", "", "", "", "", "", "", "", "", "Import", True, "") = False Then
                 GlobalModule.gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
+                FMergeBusiness.clsConnection.gf_RollbackTrans()
                 gf_ImportXBRLLinkageOCI = False
                 Exit Function
             End If
@@ -1450,7 +1459,10 @@ Public Class clsAutomationXBRLOCI
             ' columns and rebuilds the schema before filling them.
             Call gf_ClearDatatable()
 
-            Call gf_InitializeExportDataTable(cboXBRLSet)
+            If gf_InitializeExportDataTable(cboXBRLSet) = False Then
+                gf_ExportTemplate = False
+                Exit Function
+            End If
 
             sReportTitle = ""
             reportTemp = New Microsoft.Reporting.WinForms.ReportViewer
@@ -1736,7 +1748,7 @@ Public Class clsAutomationXBRLOCI
             '/* dump common data */
             Call pclsAutomationXBRLCOA.gf_InitializeExportDataTableCommon(cboXBRLSet, "3", dtExportRowException, dtExportObreRixSource, dtExportTaxonomyItem, dtExportNature, dtExportValueType, dtExportEntity)
         Catch ex As Exception
-            GlobalModule.gclsError.gf_ErrorHandler(ex, False)
+            GlobalModule.gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
@@ -1867,6 +1879,7 @@ Public Class clsAutomationXBRLOCI
             ' running.
             app.DisplayAlerts = False
             FMergeBusiness.clsExtended.gf_KillExcelProcess(app, wkb)
+            Throw
         End Try
     End Function
 #End Region

@@ -120,11 +120,12 @@ Public Class clsAutomationXBRLSOCIE
             Dim dtExceptionRow As New DataTable
             Call gf_BuildImportDataTable(dtLinkageMain, dtLinkageExtra, dtLinkageSOCIE, dtExceptionCol, dtExceptionRow)
 
-            If sOriPath.IndexOf(".xls") = -1 Then
+            If sOriPath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase) = -1 Then
                 sOriPath = sOriPath & ".xls"
             End If
             If gf_ValidateExcelFileIsOpen(sOriPath, sErrMsg) = False Then
                 GlobalModule.gclsError.gf_ErrorHandler(sErrMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gf_KillExcelProcess(app, wkb)
                 Return False
             End If
 
@@ -205,9 +206,9 @@ Public Class clsAutomationXBRLSOCIE
 
             ' The linkage sheet is checked first: the exception checks look up its accepted rows.
             tblErrLog.Rows.Clear()
-            Call gf_ValidatedImportXBRLSOCIELinkageExcel(sFin_XBRL_Set_Code, dtsLinkExcel, tblErrLog, dtLinkageMain, dtLinkageExtra, dtLinkageSOCIE, strAddXBRLTaxonomySOCIELinkageWSName)
-            Call pclsAutomationXBRLNotes.gf_ValidatedImportXBRLExceptionColExcel(sFin_XBRL_Set_Code, strObreRixSource, dtsCatExcel, False, tblErrLog, dtLinkageMain, dtLinkageExtra, dtExceptionCol, strAddXBRLTaxonomySOCIELinkageWSName, strAddXBRLExceptionCatWSName)
-            Call pclsAutomationXBRLCOA.gf_ValidatedImportXBRLExceptionRowExcel(sFin_XBRL_Set_Code, strObreRixSource, dtsElemExcel, tblErrLog, dtLinkageMain, dtExceptionRow, strAddXBRLTaxonomySOCIELinkageWSName, strAddXBRLExceptionElementWSName)
+            Dim blnValidated As Boolean = gf_ValidatedImportXBRLSOCIELinkageExcel(sFin_XBRL_Set_Code, dtsLinkExcel, tblErrLog, dtLinkageMain, dtLinkageExtra, dtLinkageSOCIE, strAddXBRLTaxonomySOCIELinkageWSName)
+            blnValidated = pclsAutomationXBRLNotes.gf_ValidatedImportXBRLExceptionColExcel(sFin_XBRL_Set_Code, strObreRixSource, dtsCatExcel, False, tblErrLog, dtLinkageMain, dtLinkageExtra, dtExceptionCol, strAddXBRLTaxonomySOCIELinkageWSName, strAddXBRLExceptionCatWSName) And blnValidated
+            blnValidated = pclsAutomationXBRLCOA.gf_ValidatedImportXBRLExceptionRowExcel(sFin_XBRL_Set_Code, strObreRixSource, dtsElemExcel, tblErrLog, dtLinkageMain, dtExceptionRow, strAddXBRLTaxonomySOCIELinkageWSName, strAddXBRLExceptionElementWSName) And blnValidated
 
             ProgressBar.Increment(35)
             Application.DoEvents()
@@ -215,6 +216,12 @@ Public Class clsAutomationXBRLSOCIE
             If tblErrLog.Rows.Count > 0 Then
                 pclsAutomationEntReference.gf_ExportErrorWorkSheet(sOriPath, tblErrLog, strErrorWsNme, strAddXBRLTaxonomySOCIELinkageWSName)
                 GlobalModule.gclsError.gf_ErrorHandler("Import failed. Please refer to """ & strErrorWsNme & """ worksheet for more information", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                ProgressBar.Value = 0
+                Return False
+            End If
+
+            If Not blnValidated Then
+                GlobalModule.gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
                 Return False
             End If
@@ -813,7 +820,9 @@ Public Class clsAutomationXBRLSOCIE
             End If
 
             Call gf_ClearDatatable()
-            Call gf_InitializeExportDataTable(cboXBRLSet)
+            If gf_InitializeExportDataTable(cboXBRLSet) = False Then
+                Return False
+            End If
 
             Call pclsConvertingRuleSetupBatch.gf_ExecuteExcel(True, New Microsoft.Reporting.WinForms.ReportViewer, lDSExport, "XBRLTaxonomy_SOCIELinkage_Automation", _
                                                              "DS_Temp_Rpt_QuanliyingSummary", "XBRLSOCIEAutomation.rdlc", sFileName, "ABC", "", sPath, "")
@@ -955,7 +964,7 @@ Public Class clsAutomationXBRLSOCIE
             Call pclsAutomationXBRLNotes.gf_InitializeExportDataTableCat(cboXBRLSet, strObreRixSource, dtExportColException, dtExportTaxonomyCat)
             Call pclsAutomationXBRLCOA.gf_InitializeExportDataTableCommon(cboXBRLSet, strObreRixSource, dtExportRowException, dtExportObreRixSource, dtExportTaxonomyItem, dtExportNature, dtExportValueType, dtExportEntity)
         Catch ex As Exception
-            GlobalModule.gclsError.gf_ErrorHandler(ex, False)
+            GlobalModule.gclsError.gf_ErrorHandler(ex, True)
             gf_InitializeExportDataTable = False
         End Try
     End Function
@@ -1005,7 +1014,7 @@ Public Class clsAutomationXBRLSOCIE
         Catch ex As Exception
             app.DisplayAlerts = False
             gf_KillExcelProcess(app, wkb)
-            gf_ChangeWorksheetName = False
+            Throw
         End Try
     End Function
 #End Region

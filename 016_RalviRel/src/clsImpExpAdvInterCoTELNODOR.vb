@@ -273,7 +273,7 @@ Public Class clsImpExpAdvInterCoTELNODOR
             ' Any path containing ".xls" anywhere, including ".xlsx", is used unchanged. Only a
             ' path without it gets ".xls" added, so "Book1" becomes "Book1.xls" but "Book1.xlsx"
             ' stays as typed.
-            intEndofOrContains = ssPath.IndexOf(".xls")
+            intEndofOrContains = ssPath.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intEndofOrContains = -1 Then
                 '.xls is not specified in the filename
                 ssPath = ssPath & ".xls"
@@ -282,6 +282,7 @@ Public Class clsImpExpAdvInterCoTELNODOR
             ' is touched.
             If gf_ValidateExcelFileIsOpen(ssPath, sErrorMsg) = False Then
                 gclsError.gf_ErrorHandler(sErrorMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gf_KillExcelProcess(lEXCEL, lWorkbook)
                 blnOk = False
                 Exit Function
             End If
@@ -2190,7 +2191,7 @@ Public Class clsImpExpAdvInterCoTELNODOR
     ''' <summary>
     ''' Reopens the file just written and expects sheets named "Sheet1" and "Sheet2". Sheet1 becomes
     ''' the transaction sheet the import looks for, and Sheet2 becomes the setup listing with a
-    ''' title. Any error closes Excel and returns the default False without a message.
+    ''' title. Any error closes Excel and is passed on to the caller.
     ''' </summary>
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, ByRef strFileName As String, ByRef blnIsAssociate As Boolean) As Boolean
         Dim lEXCEL As New Microsoft.Office.Interop.Excel.Application
@@ -2263,6 +2264,7 @@ Public Class clsImpExpAdvInterCoTELNODOR
             ' prompt.
             lEXCEL.DisplayAlerts = False
             gf_KillExcelProcess(lEXCEL, lWorkbook)
+            Throw
         End Try
 
     End Function
