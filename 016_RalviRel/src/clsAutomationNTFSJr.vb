@@ -893,39 +893,34 @@ lblExist:
         Dim dsResult As DataSet
         Dim sErrMsg, sCodeStr, sDescStr As String
 
-        Try
-            gf_ValidatedNTFSJEAllocation = False
-            sSql = ""
-            dsResult = New DataSet
+        gf_ValidatedNTFSJEAllocation = False
+        sSql = ""
+        dsResult = New DataSet
 
-            sCodeStr = sCode
-            sCodeStr = sCodeStr.Replace("'", "''")
+        sCodeStr = sCode
+        sCodeStr = sCodeStr.Replace("'", "''")
 
-            sDescStr = sDesc
-            sDescStr = sDescStr.Replace("'", "''")
+        sDescStr = sDesc
+        sDescStr = sDescStr.Replace("'", "''")
 
-            'Check whether this NTFS JE Allocation Rule Setup is exists or not
-            sSql = "SELECT Fin_Notes_MJournalCode FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) " & _
-                "WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND NTFS_M_JournalCode = '" & _
-                sCodeStr & "' AND       NTFS_M_JournalDescription = '" & sDescStr & "'"
+        'Check whether this NTFS JE Allocation Rule Setup is exists or not
+        sSql = "SELECT Fin_Notes_MJournalCode FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) " & _
+            "WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND NTFS_M_JournalCode = '" & _
+            sCodeStr & "' AND       NTFS_M_JournalDescription = '" & sDescStr & "'"
 
-            dsResult = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
+        dsResult = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
 
-            With dsResult
-                If .Tables.Count > 0 Then
-                    With .Tables(0)
-                        'If got this NTFS JE Allocation Rule setup record, the return result is true
-                        If .Rows.Count > 0 Then
-                            sFin_Notes_MJournalCode = .Rows(0).Item("Fin_Notes_MJournalCode")
-                            gf_ValidatedNTFSJEAllocation = True
-                        End If
-                    End With
-                End If
-            End With
-
-        Catch ex As Exception
-            Throw
-        End Try
+        With dsResult
+            If .Tables.Count > 0 Then
+                With .Tables(0)
+                    'If got this NTFS JE Allocation Rule setup record, the return result is true
+                    If .Rows.Count > 0 Then
+                        sFin_Notes_MJournalCode = .Rows(0).Item("Fin_Notes_MJournalCode")
+                        gf_ValidatedNTFSJEAllocation = True
+                    End If
+                End With
+            End If
+        End With
 
     End Function
 
@@ -940,39 +935,34 @@ lblExist:
         Dim dsResult As DataSet
         Dim sErrMsg, sCodeStr, sDescStr As String
 
-        Try
-            gf_ValidatedNTFSJEAllocationDuplicated = False
-            sSql = ""
-            dsResult = New DataSet
+        gf_ValidatedNTFSJEAllocationDuplicated = False
+        sSql = ""
+        dsResult = New DataSet
 
-            sCodeStr = sCode
-            sCodeStr = sCodeStr.Replace("'", "''")
+        sCodeStr = sCode
+        sCodeStr = sCodeStr.Replace("'", "''")
 
-            sDescStr = sDesc
-            sDescStr = sDescStr.Replace("'", "''")
+        sDescStr = sDesc
+        sDescStr = sDescStr.Replace("'", "''")
 
-            'Check whether this NTFS JE Allocation Rule Setup is duplicated
-            sSql = "SELECT * FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) " & _
-                "WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND " & _
-                    "NTFS_M_JournalCode = '" & sCodeStr & "' AND       " & _
-                    "NTFS_M_JournalDescription <> '" & sDescStr & "'"
+        'Check whether this NTFS JE Allocation Rule Setup is duplicated
+        sSql = "SELECT * FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) " & _
+            "WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND " & _
+                "NTFS_M_JournalCode = '" & sCodeStr & "' AND       " & _
+                "NTFS_M_JournalDescription <> '" & sDescStr & "'"
 
-            dsResult = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
+        dsResult = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
 
-            With dsResult
-                If .Tables.Count > 0 Then
-                    With .Tables(0)
-                        'If duplicated, return True
-                        If .Rows.Count > 0 Then
-                            gf_ValidatedNTFSJEAllocationDuplicated = True
-                        End If
-                    End With
-                End If
-            End With
-
-        Catch ex As Exception
-            Throw
-        End Try
+        With dsResult
+            If .Tables.Count > 0 Then
+                With .Tables(0)
+                    'If duplicated, return True
+                    If .Rows.Count > 0 Then
+                        gf_ValidatedNTFSJEAllocationDuplicated = True
+                    End If
+                End With
+            End If
+        End With
 
     End Function
 
@@ -987,39 +977,34 @@ lblExist:
         Dim dsResult As DataSet
         Dim sErrMsg, sCodeStr, sDescStr As String
 
-        Try
-            gf_ValidatedNTFSJEAllocationDescDuplicated = False
-            sSql = ""
-            dsResult = New DataSet
+        gf_ValidatedNTFSJEAllocationDescDuplicated = False
+        sSql = ""
+        dsResult = New DataSet
 
-            sCodeStr = sCode
-            sCodeStr = sCodeStr.Replace("'", "''")
+        sCodeStr = sCode
+        sCodeStr = sCodeStr.Replace("'", "''")
 
-            sDescStr = sDesc
-            sDescStr = sDescStr.Replace("'", "''")
+        sDescStr = sDesc
+        sDescStr = sDescStr.Replace("'", "''")
 
-            'Check whether this NTFS JE Allocation Rule Setup is duplicated
-            sSql = "SELECT * FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) " & _
-                "WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND " & _
-                    "NTFS_M_JournalCode <> '" & sCodeStr & "' AND       " & _
-                    "NTFS_M_JournalDescription = '" & sDescStr & "'"
+        'Check whether this NTFS JE Allocation Rule Setup is duplicated
+        sSql = "SELECT * FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) " & _
+            "WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND " & _
+                "NTFS_M_JournalCode <> '" & sCodeStr & "' AND       " & _
+                "NTFS_M_JournalDescription = '" & sDescStr & "'"
 
-            dsResult = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
+        dsResult = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
 
-            With dsResult
-                If .Tables.Count > 0 Then
-                    With .Tables(0)
-                        'If duplicated, return True
-                        If .Rows.Count > 0 Then
-                            gf_ValidatedNTFSJEAllocationDescDuplicated = True
-                        End If
-                    End With
-                End If
-            End With
-
-        Catch ex As Exception
-            Throw
-        End Try
+        With dsResult
+            If .Tables.Count > 0 Then
+                With .Tables(0)
+                    'If duplicated, return True
+                    If .Rows.Count > 0 Then
+                        gf_ValidatedNTFSJEAllocationDescDuplicated = True
+                    End If
+                End With
+            End If
+        End With
 
     End Function
 
