@@ -47,13 +47,7 @@ Partial Public Class clsTrxSOCIEEntry : Inherits clsData
             spGroupId, spSubGroup, _
              spEntity, spPeriod, spSOCIESubCategoryCode)
 
-            Try
-                ' If clearing fails, the error is passed on and ends the load through the outer
-                ' handler.
-                dgvTransferBottom.Rows.Clear()
-            Catch ex As Exception
-                Throw
-            End Try
+            dgvTransferBottom.Rows.Clear()
 
             With dsSOCIE
 
