@@ -77,13 +77,9 @@ Partial Public Class clsTrxSOCIEEntry : Inherits clsData
             dsTmp = gf_NewExecuteDataset(sSQLCmd)
 
             'Clear rows and column
-            Try
-                ' A failure while clearing this grid is passed on and ends the load through the
-                ' outer handler, as a clear failure on the other grids does.
-                dgvOCITranx.Rows.Clear()
-            Catch ex As Exception
-                Throw
-            End Try
+            ' A failure while clearing this grid ends the load through the outer handler, as a
+            ' clear failure on the other grids does.
+            dgvOCITranx.Rows.Clear()
 
             'Populate Transaction data
             With dsTmp
