@@ -1485,12 +1485,8 @@ Public Class clsWBudgetProcessTB
 
     Private Sub gf_RetrieveTBValidation(ByRef dsMap As DataSet, ByRef cboEntity As DrateTix.FMerge_LookUp)
         Dim sSql As String
-        Try
-            sSql = "SELECT * FROM Trx_COAMap WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "' AND EntityCode = '" & cboEntity.Text("Fin_Entity_Main_Code") & "'"
-            dsMap = gf_ExecuteDataset(sSql)
-        Catch ex As Exception
-            Throw
-        End Try
+        sSql = "SELECT * FROM Trx_COAMap WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "' AND EntityCode = '" & cboEntity.Text("Fin_Entity_Main_Code") & "'"
+        dsMap = gf_ExecuteDataset(sSql)
 
     End Sub
     Private Function gf_TBValidation(ByRef dsMap As DataSet, ByRef sAccSource As String) As Boolean
