@@ -149,11 +149,7 @@ Partial Public Class clsImport
         Dim encoding As New UTF8Encoding()
         Dim ed As New EncryptedData()
 
-        Try
-            doc.Load(sLocation)
-        Catch exc As Exception
-            Throw
-        End Try
+        doc.Load(sLocation)
 
         'Predefine length of Password
         sPassword = CheckPassword(sPassword)

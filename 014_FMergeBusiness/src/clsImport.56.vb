@@ -253,11 +253,7 @@ Partial Public Class clsImportGroup
         Dim ed As New EncryptedData 'must be at instance ed i declare first
 
         Dim rgbOutput As Byte()
-        Try
-            xmlDoc.Load(sLocation)
-        Catch e As Exception
-            Throw
-        End Try
+        xmlDoc.Load(sLocation)
 
         sPassword = CheckPassword(sPassword)
 
