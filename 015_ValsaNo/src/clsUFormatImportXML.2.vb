@@ -229,12 +229,8 @@ Partial Public Class clsUFormatImportXML
         Dim bEncrypted() As Byte
         Dim xmlE As XmlElement
 
-        Try
-            'Path
-            xmlEDoc.Load(sLocation)
-        Catch exc As Exception
-            Throw
-        End Try
+        'Path
+        xmlEDoc.Load(sLocation)
 
         'check the password
         sPassword = CheckPassword(sPassword)
