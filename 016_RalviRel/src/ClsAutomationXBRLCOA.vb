@@ -1735,7 +1735,6 @@ Public Class clsAutomationXBRLCOA
                 End If
             End With
         Catch ex As Exception
-            bResult = False
             Throw
         End Try
 
@@ -1782,7 +1781,6 @@ Public Class clsAutomationXBRLCOA
                 End If
             End With
         Catch ex As Exception
-            bResult = False
             Throw
         End Try
 
@@ -1828,7 +1826,6 @@ Public Class clsAutomationXBRLCOA
                 End If
             End With
         Catch ex As Exception
-            bResult = False
             Throw
         End Try
 

@@ -1202,7 +1202,6 @@ Public Class clsAutomationCFTranDesc
             End With
 
         Catch ex As Exception
-            gf_ValidatedCF = False
             Throw
         End Try
     End Function
@@ -1247,7 +1246,6 @@ Public Class clsAutomationCFTranDesc
             End With
 
         Catch ex As Exception
-            gf_ValidatedCFDuplicate = False
             Throw
         End Try
     End Function
@@ -1289,7 +1287,6 @@ Public Class clsAutomationCFTranDesc
             End With
 
         Catch ex As Exception
-            gf_ValidatedCFTransDescDuplicate = False
             Throw
         End Try
     End Function
