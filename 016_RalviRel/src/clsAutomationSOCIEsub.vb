@@ -681,7 +681,6 @@ Public Class clsAutomationSOCIESub
         Dim drResultsSOCIEMainDesc() As DataRow, strSOCIEMainDesc As String
         Dim drResultsSOCIECatType() As DataRow
         Dim strSOCIEMainCatCode As String, strSOCIEMainCatDesc As String
-        Dim strSOCIESubCatCode As String, strSOCIESubCatDesc As String
 
         Dim dr As DataRow, drMainCat As DataRow
         Dim drCheckMain() As DataRow
@@ -924,12 +923,6 @@ Public Class clsAutomationSOCIESub
                             ' Only rows that passed every check reach staging. All later Select
                             ' filters and the save routines rely on this.
                             If blnValid Then
-                                strSOCIESubCatCode = Trim(lDatatable.Rows(intRow).Item("SubCategoryCode"))
-                                strSOCIESubCatCode = strSOCIESubCatCode.Replace("'", "''")
-
-                                strSOCIESubCatDesc = Trim(lDatatable.Rows(intRow).Item("SubCategory"))
-                                strSOCIESubCatDesc = strSOCIESubCatDesc.Replace("'", "''")
-
                                 strSOCIEMainCatCode = Trim(lDatatable.Rows(intRow).Item("MainCategoryCode"))
                                 strSOCIEMainCatCode = strSOCIEMainCatCode.Replace("'", "''")
 
@@ -942,23 +935,23 @@ Public Class clsAutomationSOCIESub
                                 ' here always describes a new one.
                                 If strSOCIE_SubCategoryCode = "" Then
                                     dr = dtblSOCIESubCategory.NewRow()
-                                    dr("Code") = strSOCIESubCatCode
-                                    dr("Description") = strSOCIESubCatDesc
+                                    dr("Code") = Trim(lDatatable.Rows(intRow).Item("SubCategoryCode"))
+                                    dr("Description") = Trim(lDatatable.Rows(intRow).Item("SubCategory"))
                                     dr("Fin_SOCIE_MainCategoryCode") = strSOCIE_MainCategoryCode
-                                    dr("SOCIEMainCode") = strSOCIEMainCatCode
+                                    dr("SOCIEMainCode") = Trim(lDatatable.Rows(intRow).Item("MainCategoryCode"))
                                     dr("Fin_COA_Code") = strFin_COA_Code
                                     dtblSOCIESubCategory.Rows.Add(dr)
                                 End If
 
                                 If strSOCIE_MainCategoryCode = "" Then
-                                    ' A new main category is staged once per code, description and
-                                    ' type. Later rows naming the same main category reuse the
-                                    ' staged row instead of adding another.
-                                    drResultsSOCIECatType = dtblSOCIEMainCategory.Select("Code = '" & strSOCIEMainCatCode & "' AND Description = '" & strSOCIEMainCatDesc & "' AND Fin_SOCIE_CategoryType = '" & strFin_SOCIE_CategoryType & "'")
+                                    ' A new main category is staged once per code and description.
+                                    ' Later rows naming the same main category reuse the staged
+                                    ' row instead of adding another.
+                                    drResultsSOCIECatType = dtblSOCIEMainCategory.Select("Code = '" & strSOCIEMainCatCode & "' AND Description = '" & strSOCIEMainCatDesc & "'")
                                     If drResultsSOCIECatType.Length = 0 Then
                                         drMainCat = dtblSOCIEMainCategory.NewRow()
-                                        drMainCat("Code") = strSOCIEMainCatCode
-                                        drMainCat("Description") = strSOCIEMainCatDesc
+                                        drMainCat("Code") = Trim(lDatatable.Rows(intRow).Item("MainCategoryCode"))
+                                        drMainCat("Description") = Trim(lDatatable.Rows(intRow).Item("MainCategory"))
                                         drMainCat("Fin_SOCIE_CategoryType") = strFin_SOCIE_CategoryType
                                         dtblSOCIEMainCategory.Rows.Add(drMainCat)
                                     End If
@@ -1506,7 +1499,7 @@ Public Class clsAutomationSOCIESub
                     For z = 0 To .Rows.Count - 1
                         '   Insert sub category header and details
                         '   ===========================================
-                        drResults = dtblSOCIESubCategory.Select("ISNULL(Code,'') = '" & .Rows(z).Item("Code") & "'")
+                        drResults = dtblSOCIESubCategory.Select("ISNULL(Code,'') = '" & clsExtended.IsDBStrNull(.Rows(z).Item("Code")).Replace("'", "''") & "'")
 
                         If drResults.Length > 0 Then
                             ' The procedure name is set again for each group because the detail
@@ -1557,7 +1550,10 @@ Public Class clsAutomationSOCIESub
                                 If Not clsExtended.IsDBStrNull(drResults(intCtr1).Item("Fin_COA_Code")) = "" Then
                                     paramFin_COA_Code.Value = drResults(intCtr1).Item("Fin_COA_Code")
 
-                                    gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, strSQL, New SqlParameter() {paramFin_SOCIE_SubCategoryCode, paramFin_COA_Code})
+                                    If gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, strSQL, New SqlParameter() {paramFin_SOCIE_SubCategoryCode, paramFin_COA_Code}) = 0 Then
+                                        gf_SaveSOCIESubCategory = False
+                                        Exit Function
+                                    End If
                                 End If
 
                             Next intCtr1
