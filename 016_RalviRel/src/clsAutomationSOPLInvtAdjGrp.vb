@@ -1060,6 +1060,7 @@ Public Class clsAutomationSOPLInvtAdjGrp
                     For i = 0 To .Rows.Count - 1
 
                         strOutFin_SOPLInvtAdjGrpCode = clsExtended.IsDBStrNull(.Rows(i).Item("Fin_SOPLInvtAdjGrp_Code"))
+                        strPrevDesc = ""
 
                         If strOutFin_SOPLInvtAdjGrpCode = "" Then
                             strSQL = "Finproc_M_SOPLInvtAdj_Grp_MainInsert"
@@ -1093,7 +1094,7 @@ Public Class clsAutomationSOPLInvtAdjGrp
                             ' grouping it names. Setups left out of the file drop out of that
                             ' grouping.
                             If gf_DeleteRecord(strOutFin_SOPLInvtAdjGrpCode) = False Then
-                                clsConnection.gf_RollbackTrans()
+                                gf_SaveInvtAdjGrpMain = False
                                 Exit Function
                             End If
 
