@@ -46,6 +46,8 @@ Partial Public Class clsAutomationXBRLItem
                 End If
             End With
 
+            gf_IntializXBRLItemShared = True
+
         Catch ex As Exception
             ' The error is handled here and not rethrown, so the caller keeps whatever rows were
             ' added before the failure.
