@@ -72,7 +72,8 @@ Partial Public Class clsAutomationXBRLItem
                 End If
             End With
         Catch ex As Exception
-            fValidated = False
+            GlobalModule.gclsError.gf_ErrorHandler(ex, False)
+            fValidated = True
         End Try
         Return (fValidated)
     End Function
@@ -109,7 +110,8 @@ Partial Public Class clsAutomationXBRLItem
                 End If
             End With
         Catch ex As Exception
-            fValidated = False
+            GlobalModule.gclsError.gf_ErrorHandler(ex, False)
+            fValidated = True
         End Try
         Return (fValidated)
     End Function
@@ -272,7 +274,8 @@ Partial Public Class clsAutomationXBRLItem
                 End If
             End With
         Catch ex As Exception
-            fValidated = False
+            GlobalModule.gclsError.gf_ErrorHandler(ex, False)
+            fValidated = True
         End Try
         Return (fValidated)
     End Function
@@ -312,7 +315,8 @@ Partial Public Class clsAutomationXBRLItem
                 End If
             End With
         Catch ex As Exception
-            fValidated = False
+            GlobalModule.gclsError.gf_ErrorHandler(ex, False)
+            fValidated = True
         End Try
         Return (fValidated)
     End Function
@@ -400,7 +404,8 @@ Partial Public Class clsAutomationXBRLItem
                 End If
             End With
         Catch ex As Exception
-            fValidated = True
+            GlobalModule.gclsError.gf_ErrorHandler(ex, False)
+            fValidated = False
         End Try
         Return (fValidated)
     End Function
