@@ -406,6 +406,7 @@ Partial Public Class clsAutomationXBRLNotes
                 End If
             End With
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             gf_ValidatedXBRLWorksheet = False
         End Try
     End Function
