@@ -54,8 +54,9 @@ Partial Public Class clsAutomationXBRLNotes
             End With
 
         Catch ex As Exception
-            ' Errors are swallowed here without a message and read the same as "not found".
+            ' Errors are traced and read the same as "not found".
             gf_ValidatedNTFSSubTranx = False
+            gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
 
@@ -103,8 +104,9 @@ Partial Public Class clsAutomationXBRLNotes
             End With
 
         Catch ex As Exception
-            ' Errors are swallowed and read the same as "not found".
+            ' Errors are traced and read the same as "not found".
             gf_RerieveNTFSSubTranxRowCode = False
+            gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
 
