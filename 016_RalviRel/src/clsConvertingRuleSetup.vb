@@ -477,6 +477,9 @@ Public Class clsConvertingRuleSetup : Inherits clsData
                 ' the entity except '0001' and 'Fin999'. A cell in column 1, 3, 5 (and 7 for
                 ' non-TB rows) whose value is not one of these counts as an error.
                 lNameDataset = gf_RetrieveAccSourceRecord(cboEntity.Text("Fin_Entity_Main_Code"), Nothing, "Validate")
+                If lNameDataset Is Nothing Then
+                    Return False
+                End If
 
                 For iRow = 0 To .Rows.Count - 1
                     Call gf_CheckL5Code(dgvDetails, iRow, 1, lNameDataset, iErrorCount)
@@ -967,6 +970,7 @@ Public Class clsConvertingRuleSetup : Inherits clsData
 
             ' dtTemp is replaced by the detail rows; the header data read above is no longer
             ' needed.
+            dtTemp = New DataSet
             Call gf_RetrieveL5CodeData(sFinCode, dtTemp)
 
             dgvDetails.Rows.Clear()
@@ -1121,8 +1125,8 @@ Public Class clsConvertingRuleSetup : Inherits clsData
     ''' <summary>
     ''' The CTE limits imported accounts to the rule's own group and entity. The LEFT JOINs keep
     ''' detail lines whose accounts are no longer in the imported TB, with empty codes and
-    ''' descriptions. Rows come back ordered by worksheet description. On any error the dataset
-    ''' passed in is left as it was.
+    ''' descriptions. Rows come back ordered by worksheet description. Any error is shown, and the
+    ''' dataset passed in is left as it was.
     ''' </summary>
     Public Sub gf_RetrieveL5CodeData(ByRef sFinCode As String, ByRef lDataset As DataSet)
         Try
@@ -1152,7 +1156,7 @@ Public Class clsConvertingRuleSetup : Inherits clsData
             lDataset = clsConnection.gf_NewExecuteDataset(strSQL)
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Sub
 #End Region
