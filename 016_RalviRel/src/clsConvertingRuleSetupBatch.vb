@@ -803,6 +803,10 @@ Public Class clsConvertingRuleSetupBatch
                             dgvDetail.Rows(iRow).Cells("Status").Value = sErrorMsg
                             dgvDetail.Rows(iRow).Cells("Status").Style.BackColor = Color.Red
                             dgvDetail.Rows(iRow).Cells("Progress").Value = 0
+                            dtblExport1.Clear()
+                            dtblExport2.Clear()
+                            dtblExport3.Clear()
+                            dtblExport4.Clear()
                         End Try
 
                         If bExportSuccess = True Then
@@ -1194,6 +1198,7 @@ Public Class clsConvertingRuleSetupBatch
                                 .Rows(iRow).Cells("Status").Value = resourcesError.GetString("FileNotExits")
                                 .Rows(iRow).Cells("Status").Style.BackColor = Color.Beige
                                 .Rows(iRow).Cells("Progress").Value = 0
+                                Continue For
                             End If
 
                             gf_ProgressBarHandle(dgvDetail, iRow, 25)
@@ -1244,7 +1249,7 @@ Public Class clsConvertingRuleSetupBatch
                                                         'assign rules to datagridview
                                                         gs_AssignImportDatatoDGV(dtblWorking, dgvImportRule, dsWorksheetListing)
 
-                                                        gf_SaveRecord(sEntityCode, cboPeriod, dgvDetail, iRow, dgvImportRule, sRuleCode, sDesc)
+                                                        If gf_SaveRecord(sEntityCode, cboPeriod, dgvDetail, iRow, dgvImportRule, sRuleCode, sDesc) = False Then Continue For
 
                                                         Dim sYear As String = ""
                                                         Dim sPeriod As String = ""
@@ -1652,7 +1657,7 @@ Public Class clsConvertingRuleSetupBatch
                                     ' For "TB" rows the offset code is neither checked nor kept.
                                     ' This matches the "NotForTB" notes the export puts on the
                                     ' sample sheet's offset cells.
-                                    If sWorksheetTab <> "TB" Then
+                                    If sWorksheetTab.ToUpper <> "TB" Then
                                         sAccSource = IsDBStrNull(.Rows(i).Item("offset_acccode"))
                                         If gf_CheckL5Code(lLevelFiveDataSet, tblTempErrorLog, sAccSource, 8, i) = False Then gf_ImportFromExcelValidated = False
                                     End If
@@ -1663,7 +1668,7 @@ Public Class clsConvertingRuleSetupBatch
                                     row("Subsititue_DebitBalCode") = Trim(IsDBStrNull(.Rows(i).Item("subsititue_debitbalcode")))
                                     row("Subsititue_CreditBalCode") = Trim(IsDBStrNull(.Rows(i).Item("subsititue_creditbalcode")))
 
-                                    If sWorksheetTab <> "TB" Then
+                                    If sWorksheetTab.ToUpper <> "TB" Then
                                         row("Offset_AccCode") = Trim(IsDBStrNull(.Rows(i).Item("offset_acccode")))
                                     Else
                                         ' GroupBy_L4Code and Offset_AccCode are string columns, so
@@ -1762,13 +1767,13 @@ Public Class clsConvertingRuleSetupBatch
     ''' linked row per logged error.
     ''' </summary>
     Private Sub gf_AssignErrorLogWorksheet(ByRef tblTempErrorLog As DataTable, ByRef strImportPath As String)
+        Dim xlApp As Excel.Application = Nothing
+        Dim xlWorkBookError As Excel.Workbook = Nothing
         Try
             If tblTempErrorLog.Rows.Count > 0 Then
                 Dim SfgrdFileExport As New SaveFileDialog
                 Dim xSheetError As Excel.Worksheet
                 Dim sPageSetupname As String
-                Dim xlApp As Excel.Application
-                Dim xlWorkBookError As Excel.Workbook
                 Dim xlWorkSheet1 As Excel.Worksheet
                 xlApp = CreateObject("Excel.Application")
                 xlWorkBookError = xlApp.Workbooks.Open(strImportPath)
@@ -1808,6 +1813,8 @@ Public Class clsConvertingRuleSetupBatch
             End If
 
         Catch ex As Exception
+            If xlApp IsNot Nothing Then gf_KillExcelProcess(xlApp, xlWorkBookError)
+            gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Sub
 
@@ -1928,6 +1935,7 @@ Public Class clsConvertingRuleSetupBatch
         Dim sL5CodeVersion As String
         Dim strsql As String
         Dim dsData As DataSet
+        Dim bTransBegun As Boolean = False
 
         Try
             sL5CodeVersion = "0"
@@ -1948,6 +1956,7 @@ Public Class clsConvertingRuleSetupBatch
             End With
 
             clsConnection.gf_BeginTrans()
+            bTransBegun = True
             'remove the old rules if any
             If sL5CodeVersion <> "0" Then
 
@@ -1960,6 +1969,7 @@ Public Class clsConvertingRuleSetupBatch
                                                               "M_ConvertingRule_Setup") = True Then
 
                         clsConnection.gf_CommitTrans()
+                        gf_SaveRecord = True
                         With dgvDetail
                             .Rows(iRowIndex).Cells("Status").Value = "Completed. "
                             .Rows(iRowIndex).Cells("Status").Style.BackColor = Color.LimeGreen
@@ -1989,6 +1999,7 @@ Public Class clsConvertingRuleSetupBatch
                                                         "M_ConvertingRule_Setup") = True Then
 
                     clsConnection.gf_CommitTrans()
+                    gf_SaveRecord = True
 
                     With dgvDetail
                         .Rows(iRowIndex).Cells("Status").Value = "Completed. "
@@ -2005,7 +2016,13 @@ Public Class clsConvertingRuleSetupBatch
                 End If
             End If
         Catch ex As Exception
-
+            If bTransBegun Then clsConnection.gf_RollbackTrans()
+            gf_SaveRecord = False
+            With dgvDetail
+                .Rows(iRowIndex).Cells("Status").Value = resourcesError.GetString("ErrOccurOverwrite")
+                .Rows(iRowIndex).Cells("Status").Style.BackColor = Color.Beige
+                .Rows(iRowIndex).Cells("Progress").Value = 0
+            End With
         End Try
     End Function
 
