@@ -136,6 +136,7 @@ Public Class clsConvertingRuleWorksheetNameSetup
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, strProcedureName, _
             sqlCode, sqlRegion, sqlDesc, sqlShowOnSummary, sqlShowFlag, _
             IIf(sFinCode = "", sqlNewCode, Nothing))
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
@@ -206,6 +207,7 @@ Public Class clsConvertingRuleWorksheetNameSetup
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
+            gf_DeleteRecord = False
         End Try
     End Function
 
@@ -315,6 +317,7 @@ Public Class clsConvertingRuleWorksheetNameSetup
             End With
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            gf_Validate = False
         End Try
     End Function
 
