@@ -702,7 +702,7 @@ Public Class clsDictionary
                                     ' import. Description text from the sheet is not passed
                                     ' through this list.
                                     If Not pf_ImportCOAExcelValidation(.Item(0)) Then
-                                        gclsError.gf_ErrorHandler("Invalid. Excel field not allow to have special character, at Row " & lI + .Item("RowNo") - 1, MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
+                                        gclsError.gf_ErrorHandler("Invalid. Excel field not allow to have special character, at Row " & 1 + .Item("RowNo"), MessageBoxButtons.OK, MessageBoxIcon.Hand, True)
                                         pf_ImportCOAExcelValidation = False
                                         Exit Function
                                     End If
