@@ -397,11 +397,12 @@ Partial Public Class clsImportJournalTool
                                 If bFirstEntryRecord = True Then
                                     If clsExtended.IsDBStrNull(.Rows(i).Item(strDSCol7)) <> "" Then
                                         ' Column G may be blank. Otherwise it must be yes, no,
-                                        ' true, false, y or t, in any case. Any other value gives
-                                        ' code 7.
+                                        ' true, false, y, n, t or f, in any case. Any other value
+                                        ' gives code 7.
                                         If clsExtended.IsDBStrNull(.Rows(i).Item(strDSCol7)).ToLower = "yes" Or clsExtended.IsDBStrNull(.Rows(i).Item(strDSCol7)).ToLower = "no" Or
                                             clsExtended.IsDBStrNull(.Rows(i).Item(strDSCol7)).ToLower = "true" Or clsExtended.IsDBStrNull(.Rows(i).Item(strDSCol7)).ToLower = "false" Or
-                                            clsExtended.IsDBStrNull(.Rows(i).Item(strDSCol7)).ToLower = "y" Or clsExtended.IsDBStrNull(.Rows(i).Item(strDSCol7)).ToLower = "t" Then
+                                            clsExtended.IsDBStrNull(.Rows(i).Item(strDSCol7)).ToLower = "y" Or clsExtended.IsDBStrNull(.Rows(i).Item(strDSCol7)).ToLower = "t" Or
+                                            clsExtended.IsDBStrNull(.Rows(i).Item(strDSCol7)).ToLower = "n" Or clsExtended.IsDBStrNull(.Rows(i).Item(strDSCol7)).ToLower = "f" Then
 
 
                                         Else
