@@ -31,7 +31,7 @@ Partial Public Class clsImportJournalTool
                         sErrorMsg = sErrorMsgPassIn & " is missing"
 
                     Case 1          'No data is entered on both field. Please enter in either
-                        sErrorMsg = "No data is entered on both " & sErrorMsgPassIn & ". Please enter in either & " & sControlDesc
+                        sErrorMsg = "No data is entered on both " & sErrorMsgPassIn & ". Please enter in either " & sControlDesc
 
                     Case 2          'Maximum length
                         sErrorMsg = "The maximum length for this field is " & sErrorMsgPassIn
@@ -267,11 +267,11 @@ Partial Public Class clsImportJournalTool
                 End If
             End With
 
-            ' Excludes the group's CurrentPL account. If the subquery returns no row, the
-            ' comparison with NULL is never true and no COA rows are returned.
+            ' Excludes the group's CurrentPL account. If the subquery returns no row or a NULL
+            ' CurrentPL, no account is excluded.
             sSQLString = "SELECT Fin_COA_Code, COA_Code, Description FROM M_COA_LevelFour WITH (NOLOCK) WHERE GroupCode = '" & Replace(CStr(clsData.GroupId), "'", "''") & "' AND " & _
-                         "      Fin_COA_Code <> (SELECT CurrentPL FROM M_GroupProfile WITH (NOLOCK) " & _
-                         "                       WHERE GroupCode = '" & Replace(CStr(clsData.GroupId), "'", "''") & "')"
+                         "      Fin_COA_Code NOT IN (SELECT CurrentPL FROM M_GroupProfile WITH (NOLOCK) " & _
+                         "                       WHERE GroupCode = '" & Replace(CStr(clsData.GroupId), "'", "''") & "' AND CurrentPL IS NOT NULL)"
 
             lDs = clsConnection.gf_ExecuteDataset(sSQLString)
             With lDs
