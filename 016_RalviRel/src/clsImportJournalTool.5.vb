@@ -131,8 +131,9 @@ Partial Public Class clsImportJournalTool
             End If
             Return bReturn
         Catch ex As Exception
-            ' Any exception, including one from the database call, ends as False without an error
-            ' row being logged.
+            ' Any exception, including one from the database call, ends as False. The exception is
+            ' traced, but no error row is added.
+            gclsError.gf_ErrorHandler(ex, False)
             Return False
         End Try
     End Function
@@ -246,6 +247,7 @@ Partial Public Class clsImportJournalTool
             End If
             Return bReturn
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
             Return False
         End Try
     End Function
