@@ -534,7 +534,7 @@ Partial Public Class clsImportJournalTool
 
     ''' <summary>
     ''' Inserts the detail rows whose JournalNo matches this header. With no matching rows it
-    ''' inserts nothing and still returns True. An exception returns False without reporting, and
+    ''' inserts nothing and still returns True. An exception is reported and returns False, and
     ''' the caller rolls back.
     ''' </summary>
     Private Function pf_SaveDetail(ByRef sFinJournalCode As String, ByRef sValidateJournalNo As String, ByRef dtblJournalDetail As DataTable) As Boolean
@@ -593,6 +593,7 @@ Partial Public Class clsImportJournalTool
 
             Return True
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
             Return False
         End Try
     End Function
