@@ -231,9 +231,8 @@ Partial Public Class clsImportJournalTool
                     objExcel.ActiveWindow.DisplayGridlines = True
                 Next
             Catch ex As Exception
-                ' this occurs since after excel.quit the bookmark refers to a component object that excel closes before 
-                ' the application gets to this position
-                clsExtended.gf_KillExcelProcess(objExcel, objWB)
+                ' The outer Catch closes Excel, without saving, and passes the error on.
+                Throw
             End Try
 
             ' Selecting the journal sheet before saving makes it the sheet shown when the file is
@@ -243,6 +242,7 @@ Partial Public Class clsImportJournalTool
             ' would block the save.
             objExcel.DisplayAlerts = False
             objWB.Save()
+            gf_ChangeWorksheetName = True
             clsExtended.gf_KillExcelProcess(objExcel, objWB)
 
         Catch ex As Exception
