@@ -7,6 +7,9 @@ Imports FMergeBusiness
 ''' </summary>
 Public Class clsMappingFormula
 
+    Private msDefaultGroupCode As String
+    Private msDefaultEntityCode As String
+
     ''' <summary>
     ''' Binds the formulas of the group and entity to the grid and turns the code and description
     ''' columns into lookup columns.
@@ -126,6 +129,7 @@ Public Class clsMappingFormula
                 .Columns(6).Visible = False
                 .Columns(8).Visible = False
             End With
+            Return True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -172,6 +176,7 @@ Public Class clsMappingFormula
                 .Columns(3).Width = 200
                 .ReadOnly = True
             End With
+            Return True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
@@ -368,6 +373,7 @@ Public Class clsMappingFormula
             'Delete records before inserting
             sSQL = "DELETE FROM M_COAFormula WHERE GroupCode='" & gf_SqlText(sGroupCode) & "' AND ISNULL(EntityCode,0)=ISNULL('" & gf_SqlText(sEntityCode) & "',0)"
 
+            clsConnection.gf_BeginTrans()
             clsConnection.gf_ExecuteDataset(sSQL)
             Application.DoEvents()
 
@@ -399,13 +405,15 @@ Public Class clsMappingFormula
 
                         'Write into DB'
 
-                        clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sStoredProcedure, New SqlParameter() {prmFin_COAFormulaCode, prmGroupCode, prmSubGroupCode, prmEntityCode, prmFromAccCode, prmToAccCode, prmFin_AccountTypeCode, prmFin_COA_LevelOne_Code, prmFin_COAFormulaCodeReturn})
+                        clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sStoredProcedure, New SqlParameter() {prmFin_COAFormulaCode, prmGroupCode, prmSubGroupCode, prmEntityCode, prmFromAccCode, prmToAccCode, prmFin_AccountTypeCode, prmFin_COA_LevelOne_Code, prmFin_COAFormulaCodeReturn})
 
                     End If
 
                 Next
             End With
+            clsConnection.gf_CommitTrans()
         Catch ex As Exception
+            clsConnection.gf_RollbackTrans()
             gclsError.gf_ErrorHandler(ex, True)
             Return False
 
@@ -631,6 +639,8 @@ Public Class clsMappingFormula
         Try
             gf_RetrieveRecord = True
 
+            msDefaultGroupCode = sGroupCode
+            msDefaultEntityCode = sEntityCode
             sSQL = "SELECT * FROM M_COAFormula WITH (NOLOCK) WHERE GroupCode = '" & gf_SqlText(sGroupCode) & "' AND EntityCode = '" & gf_SqlText(sEntityCode) & "'"
             dsDataSet = clsConnection.gf_ExecuteDataset(sSQL)
 
@@ -761,9 +771,11 @@ Public Class clsMappingFormula
         Try
             sSQL = ""
             If sType = "COAMapping" Then
-                sSQL = "SELECT * FROM Trx_COAMapping WITH (NOLOCK) WHERE AccSource = '" & gf_SqlText(sCode) & "' AND Description = '" & gf_SqlText(sDescription) & "'"
+                sSQL = "SELECT * FROM Trx_COAMapping WITH (NOLOCK) WHERE AccSource = '" & gf_SqlText(sCode) & "' AND Description = '" & gf_SqlText(sDescription) & "'" & _
+                       " AND GroupCode = '" & gf_SqlText(msDefaultGroupCode) & "' AND EntityCode = '" & gf_SqlText(msDefaultEntityCode) & "'"
             Else
-                sSQL = "SELECT * FROM M_COA_LevelOne WITH (NOLOCK) WHERE COA_LevelOne_Code = '" & gf_SqlText(sCode) & "' AND Description = '" & gf_SqlText(sDescription) & "'"
+                sSQL = "SELECT * FROM M_COA_LevelOne WITH (NOLOCK) WHERE COA_LevelOne_Code = '" & gf_SqlText(sCode) & "' AND Description = '" & gf_SqlText(sDescription) & "'" & _
+                       " AND GroupCode = '" & gf_SqlText(msDefaultGroupCode) & "'"
             End If
 
             dsDataSet = clsConnection.gf_ExecuteDataset(sSQL)
