@@ -37,14 +37,15 @@ Public Class clsRptPackageCommon
                                        ByRef txtFileName As FMerge_TextBox, _
                                        ByRef blnCreateExcel As Boolean) As Boolean
         Dim sFullFilename As String
-        Dim xlApp As Excel.Application
-        Dim xlWkBk As Excel.Workbook
+        Dim xlApp As Excel.Application = Nothing
+        Dim xlWkBk As Excel.Workbook = Nothing
         Dim xlWkSht As Excel.Worksheet
         Dim sNewFilenameWExt As String
         Try
             gf_CreateExcelFile = True
             'if the file does not exists... creates a new file..
-            sFullFilename = Trim(txtLocation.Text) & "\" & Trim(txtFileName.Text) & ".xlsx"
+            sFullFilename = txtLocation.Text & "\" & txtFileName.Text & ".xlsx"
+            ' The path is checked untrimmed, as it is saved here and opened by the later steps.
             ' If the file already exists, nothing is created, blnCreateExcel is left unchanged and
             ' the function still returns True.
             If File.Exists(sFullFilename) = False Then
@@ -70,6 +71,7 @@ Public Class clsRptPackageCommon
         Catch ex As Exception
             MsgBox(ex.Message)
             gf_CreateExcelFile = False
+            If xlApp IsNot Nothing Then Call clsExtended.gf_KillExcelProcess(xlApp, xlWkBk)
         End Try
     End Function
 
@@ -79,8 +81,8 @@ Public Class clsRptPackageCommon
                                                ByRef txtFileName As FMerge_TextBox) As Boolean
         Dim dtTemp As DataTable
         Dim sFilename As String
-        Dim xlApp As Excel.Application
-        Dim xlWkBk As Excel.Workbook
+        Dim xlApp As Excel.Application = Nothing
+        Dim xlWkBk As Excel.Workbook = Nothing
         Dim xlWkSht As Excel.Worksheet
         Dim xlSummaryWkSht As Excel.Worksheet
         Dim iWkSht As Integer
@@ -121,6 +123,9 @@ Public Class clsRptPackageCommon
             sFilename = txtLocation.Text & "\" & txtFileName.Text & ".xlsx"
             'create excel application
             xlApp = New Excel.Application
+            ' Alerts are off from the start, so neither a sheet deletion nor saving back to the
+            ' path the workbook was opened from stops on a hidden Excel prompt.
+            xlApp.DisplayAlerts = False
             xlWkBk = xlApp.Workbooks.Open(sFilename)
             xlSummaryWkSht = xlWkBk.Sheets(sSummarySheetName)
             xlSummaryWkSht.Select()
@@ -145,9 +150,6 @@ Public Class clsRptPackageCommon
             Next iWkSht
             '---------------------------------------------------------------------------
             xlSummaryWkSht.Select()
-            ' Saving back to the path the workbook was opened from would otherwise raise an Excel
-            ' prompt.
-            xlApp.DisplayAlerts = False
             xlWkBk.SaveAs(sFilename)
 
             'releasing com objects.
@@ -155,6 +157,7 @@ Public Class clsRptPackageCommon
         Catch ex As Exception
             MsgBox(ex.Message)
             gf_RemoveUnwantedWorksheet = False
+            If xlApp IsNot Nothing Then Call clsExtended.gf_KillExcelProcess(xlApp, xlWkBk)
         End Try
     End Function
 
