@@ -147,6 +147,7 @@ Partial Public Class clsRptPackageFSBatch
                                                         sqlParIntCustomize,
                                                         sqlParCustomDetailTotalOnly)
         Catch ex As Exception
+            Throw
 
         End Try
     End Sub
@@ -229,6 +230,7 @@ Partial Public Class clsRptPackageFSBatch
                                                         sqlParIntCustomize,
                                                         sqlParCustomDetailTotalOnly)
         Catch ex As Exception
+            Throw
 
         End Try
     End Sub
@@ -298,6 +300,7 @@ Partial Public Class clsRptPackageFSBatch
                                                         sqlParIntCustomize, _
                                                         sqlParCustomDetailTotalOnly)
         Catch ex As Exception
+            Throw
 
         End Try
     End Sub
@@ -378,6 +381,7 @@ Partial Public Class clsRptPackageFSBatch
                                                         sqlParIntMP, _
                                                         sqlParCustomDetailTotalOnly)
         Catch ex As Exception
+            Throw
 
         End Try
     End Sub
