@@ -36,7 +36,7 @@ Partial Public Class clsRptPackageFSBatch
                                 ByRef strGroupName As String, _
                                 ByRef strReportDesc As String _
                                 )
-        ' Any exception is swallowed, so the caller gets no error. Outputs assigned before the
+        ' Any exception is passed on to the caller. Outputs assigned before the
         ' failure keep their new values, and inDataset keeps whatever it held before.
         Try
 
@@ -136,6 +136,7 @@ Partial Public Class clsRptPackageFSBatch
             inDataset = gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_ProfitLoss", prmFinGroup, prmFinParent, prmFinEntity, prmFinToPeriod, prmLevel, prmRemoveZero, prmGroupOnly, prmCashFlow, prmShowAcc, prmintCust, prmintReportType, prmCustomDetailTotalOnly)
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -221,6 +222,7 @@ Partial Public Class clsRptPackageFSBatch
                                       prmintCust, _
                                       prmCustomDetailTotalOnly)
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
@@ -304,6 +306,7 @@ Partial Public Class clsRptPackageFSBatch
                                       prmintCust, _
                                       prmCustomDetailTotalOnly)
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
@@ -383,6 +386,7 @@ Partial Public Class clsRptPackageFSBatch
                                       prmintCust, _
                                       prmCustomDetailTotalOnly)
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
