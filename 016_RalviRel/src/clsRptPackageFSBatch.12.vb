@@ -44,7 +44,7 @@ Partial Public Class clsRptPackageFSBatch
                                 ByRef strReportDesc As String)
 
 
-        ' Every error in this method is caught and dropped. On failure, inDataset and the ByRef
+        ' Every error in this method is passed on to the caller. On failure, inDataset and the ByRef
         ' strings keep whatever the caller passed in.
         Try
 
@@ -131,7 +131,7 @@ Partial Public Class clsRptPackageFSBatch
                     End If
                     ' Row 0 is the latest period, so the date shown is the quarter end. This line
                     ' sits outside the row-count check. With no rows it raises, the Catch below
-                    ' drops it and the stored procedure is not called.
+                    ' passes it on and the stored procedure is not called.
                     strReportDesc = clsError.resourcesError.GetString("PLReportQuarterly") & " " & Format(CDate(dsTblPeriod.Tables(0).Rows(0)("EndDate")), "dd MMM yyyy")
                     ' Codes for @iReportType here: 0 month, 1 quarter, 2 year.
                     paramReportType.Value = 1
@@ -158,6 +158,7 @@ Partial Public Class clsRptPackageFSBatch
 
 
         Catch ex As Exception
+            Throw
         Finally
         End Try
 
@@ -185,8 +186,8 @@ Partial Public Class clsRptPackageFSBatch
 
         Try
             ' Returns True unless an exception reaches the Catch below, and sErrorMsg is written
-            ' only in that case. Errors inside the gf_ProcessOCIRpt* methods are caught there and
-            ' never reach this point.
+            ' only in that case. Errors inside the gf_ProcessOCIRpt* methods are passed on to
+            ' that Catch.
             gf_InitializeOCIRpt = True
             Dim gdsData As New DataSet
             Dim sRDLCFileName As String = "Rpt_StatementComprehensiveIncome.rdlc"
@@ -281,8 +282,8 @@ Partial Public Class clsRptPackageFSBatch
                                 ByRef strReportDesc As String)
 
 
-        ' Errors are dropped here as well. The caller then exports whatever gdsData already held,
-        ' which is an empty DataSet when called from gf_InitializeOCIRpt.
+        ' Errors are passed on to the caller, which reports them through sErrorMsg when called
+        ' from gf_InitializeOCIRpt.
         Try
 
             Dim paramFromGroup As New SqlClient.SqlParameter("@FinGroup", SqlDbType.Int)
@@ -347,7 +348,7 @@ Partial Public Class clsRptPackageFSBatch
                     End If
 
                     ' Row 0 is the quarter's last period, so its EndDate is the quarter end. With
-                    ' no rows this raises before the procedure call, and the Catch below drops it.
+                    ' no rows this raises before the procedure call, and the Catch below passes it on.
                     strReportDesc = clsError.resourcesError.GetString("PLReportQuarterly") & " " & Format(CDate(dsTblPeriod.Tables(0).Rows(0)("EndDate")), "dd MMM yyyy")
                     ' @RptType and @iReportType carry different codes for the same choice: quarter
                     ' 2/1, month 1/0, year 0/2. @iReportType follows the same numbering as the
@@ -378,6 +379,7 @@ Partial Public Class clsRptPackageFSBatch
 
 
         Catch ex As Exception
+            Throw
         Finally
         End Try
 
@@ -423,9 +425,10 @@ Partial Public Class clsRptPackageFSBatch
                 paramGroupOnly.Value = False
             End If
             paramFinEntity.Value = cboEntity.Text("Fin_Entity_Main_Code")
-            ' The @FinGroup value set above is overwritten here with the selected group's code.
+            ' The @FinGroup value set above is overwritten here with the selected group's code
+            ' when a group is selected.
             ' @FinEntity always takes the entity's code, whichever branch ran above.
-            paramFromGroup.Value = cboGroup.Text("Fin_Entity_Main_Code")
+            If cboGroup.Text("Fin_Entity_Main_Code") <> "" Then paramFromGroup.Value = cboGroup.Text("Fin_Entity_Main_Code")
             paramToPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
             paramLevel.Value = cboLevel.Text("ParameterID")
             paramRemoveZero.Value = chkRemoveZero.Checked
@@ -453,6 +456,7 @@ Partial Public Class clsRptPackageFSBatch
 
 
         Catch ex As Exception
+            Throw
         Finally
         End Try
 
@@ -526,6 +530,7 @@ Partial Public Class clsRptPackageFSBatch
 
 
         Catch ex As Exception
+            Throw
         Finally
         End Try
 
