@@ -69,6 +69,7 @@ Partial Public Class clsRptPackageFSBatch
             inDataset = gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_StatementOfComprehensiveIncome_MultipleQuarterly", pCSOSGroup, pCSOSParent, pCSOSEntity, pCSOSToPeriod, pCSOSLevel, pCSOSRemoveZero, pCSOSGroupOnly, pCSOSShowAcc, pCSOSCashFlow)
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -245,6 +246,7 @@ Partial Public Class clsRptPackageFSBatch
             End If
             inDataset = gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_SOCIE", pCSOSGroup, pCSOSParent, pCSOSEntity, pCSOSToPeriod, pCSOSLevel, pCSOSDetails, pCSOSGroupOnly, pCSOSReportType, pCSOSRemoveZero, pCSOSCashFlow, pCSOSShowAcc, pCSOSOCIAbovePL, pCSOSHideAdjBalBF, pCSOSHidePYA, pCSOSHideOCIE, pCSOSHideOwnerTranx, pCSOSVariance)
         Catch ex As Exception
+            Throw
         End Try
 
 
@@ -483,6 +485,7 @@ Partial Public Class clsRptPackageFSBatch
                 inDataset.Tables.Add(dtZ)
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 #End Region
