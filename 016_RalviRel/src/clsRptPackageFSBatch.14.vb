@@ -242,6 +242,7 @@ Partial Public Class clsRptPackageFSBatch
             int_FinToPeriod, int_intLevel, bit_bRemoveZero, bit_bGroupOnly, bit_CashFlow, bit_ShowAcc, _
             int_intCustomize, int_iReportType, bit_CustomDetailTotalOnly)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -307,6 +308,7 @@ Partial Public Class clsRptPackageFSBatch
             int_FinToPeriod, int_intLevel, bit_bRemoveZero, bit_bGroupOnly, bit_CashFlow, bit_ShowAcc, _
             int_intCustomize, bit_CustomDetailTotalOnly)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -367,6 +369,7 @@ Partial Public Class clsRptPackageFSBatch
             int_FinToPeriod, int_intLevel, bit_bRemoveZero, bit_bGroupOnly, bit_CashFlow, bit_ShowAcc, _
             int_intCustomize, bit_CustomDetailTotalOnly)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -419,6 +422,7 @@ Partial Public Class clsRptPackageFSBatch
             int_FinToPeriod, int_intLevel, bit_bRemoveZero, bit_bGroupOnly, bit_CashFlow, bit_ShowAcc, _
             int_intCustomize, bit_CustomDetailTotalOnly)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     '====================================
