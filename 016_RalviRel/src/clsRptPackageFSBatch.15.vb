@@ -38,8 +38,8 @@ Partial Public Class clsRptPackageFSBatch
             If rdIndustries.Checked Then
                 ' The last three ByRef arguments bind by position. strName receives the report
                 ' title, strDesc the group or entity name, and strCurr the year type and period
-                ' text. Exceptions inside the three process subs are caught there, so this Catch
-                ' only sees failures from the rename and the export.
+                ' text. Exceptions inside the three process subs are passed back up, so this Catch
+                ' also sees failures from fetching the data.
                 gf_ProcessIndRpt(cboFromPeriod, cboGroup, cboEntity, chkRemoveZero, chkShowDetail, cboLevel, rdMainGroup, cboFormatType, inDataset, strName, strDesc, strCurr)
             ElseIf rdLocation.Checked Then
                 gf_ProcessLocRpt(cboFromPeriod, cboGroup, cboEntity, chkRemoveZero, chkShowDetail, cboLevel, rdMainGroup, cboFormatType, inDataset, strName, strDesc, strCurr)
@@ -123,12 +123,12 @@ Partial Public Class clsRptPackageFSBatch
             ' pgTransactionYearType is empty, the result starts with that space.
             strReportDesc = pgTransactionYearType & " " & cboFromPeriod.Text
 
-            ' If this call throws, the empty Catch below leaves inDataset as the caller passed it.
-            ' The title, name and description set above are still returned.
+            ' If this call throws, the Catch below passes the exception on to the caller.
             inDataset = FMergeBusiness.clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Rpt_Segment_Industries", paraGroupId, paraParentCode, paraEntityCode, paraToPeriod, _
                                                                                      paraLevel, paraRemoveZero, paraGroupOnly, paraCashFlow, paraShowAcc, _
                                                                                      paraSecondary, paraMainGroup, paraCustomize)
         Catch ex As Exception
+            Throw
 
         End Try
 
@@ -194,6 +194,7 @@ Partial Public Class clsRptPackageFSBatch
                                                                                      paraLevel, paraRemoveZero, paraGroupOnly, paraCashFlow, paraShowAcc, _
                                                                                      paraSecondary, paraMainGroup, paraCustomize)
         Catch ex As Exception
+            Throw
 
         End Try
 
@@ -258,6 +259,7 @@ Partial Public Class clsRptPackageFSBatch
                                                                                      paraLevel, paraRemoveZero, paraGroupOnly, paraCashFlow, paraShowAcc, _
                                                                                      paraSecondary, paraMainGroup, paraCustomize)
         Catch ex As Exception
+            Throw
 
         End Try
 
@@ -287,8 +289,8 @@ Partial Public Class clsRptPackageFSBatch
             ' gf_ProcessJrListRpt then treat that period as unset and send "" for it.
             If Not cboFromPeriod.Text.Trim = "" Then cboFromPeriod.ReturnID(cboFromPeriod.Text, cboFromPeriod.ReturnValue) Else cboFromPeriod.Text = ""
             If Not cboToPeriod.Text.Trim = "" Then cboToPeriod.ReturnID(cboToPeriod.Text, cboToPeriod.ReturnValue) Else cboToPeriod.Text = ""
-            ' Exceptions raised while fetching the data are caught inside gf_ProcessJrListRpt. In
-            ' that case the empty DataSet created above is what gets exported.
+            ' Exceptions raised while fetching the data are passed on by gf_ProcessJrListRpt and
+            ' caught below.
             gf_ProcessJrListRpt(cboGroup, cboEntity, cboFromYear, cboToYear, cboFromPeriod, cboToPeriod, cboAgrGroup, cboAgrEntity, inDataset)
             ps_ChangeDSTblName(inDataset, strWsName)
             gclsReport.gf_ExecuteExcel2ReportPara(rptView, inDataset, sReportName, strWsName, sRptName, sWsDesc, reportName, "", txtLocation.Text)
@@ -331,10 +333,10 @@ Partial Public Class clsRptPackageFSBatch
             If Not cboEntity.Text.Trim = "" Then paraEntity.Value = cboEntity.Text("Fin_Entity_Main_Code") Else paraEntity.Value = ""
             If Not cboAgrGroup.Text.Trim = "" Then paraAgrgroup.Value = cboAgrGroup.Text("Fin_Entity_Main_Code") Else paraAgrgroup.Value = ""
             If Not cboAgrEntity.Text.Trim = "" Then paraAgrEntity.Value = cboAgrEntity.Text("Fin_Entity_Main_Code") Else paraAgrEntity.Value = ""
-            ' If this call throws, the empty Catch leaves inDataset unchanged and no error reaches
-            ' the caller.
+            ' If this call throws, the Catch passes the exception on to the caller.
             inDataset = FMergeBusiness.clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Trx_JournalTransactionListingReport", paraGroupId, paraFromYear, paraFromPeriod, paraToYear, paraToPeriod, paraGroup, paraEntity, paraAgrgroup, paraAgrEntity)
         Catch ex As Exception
+            Throw
 
         End Try
 
