@@ -42,8 +42,8 @@ Partial Public Class clsRptPackageFSBatch
         Dim prmChangePLDivtoRE As New SqlParameter("@ChangePLDivtoRE", SqlDbType.Bit)
         Dim prmOrderBy As New SqlParameter("@SortBy", SqlDbType.Int)
 
-        ' Every exception is swallowed, so on failure inDataset keeps whatever the caller passed
-        ' in and the caller gets no error.
+        ' Any exception is passed on to the caller, so a failed procedure call is not hidden
+        ' behind the dataset the caller passed in.
         Try
             prmGroupCode.Value = GroupId
 
@@ -121,7 +121,7 @@ Partial Public Class clsRptPackageFSBatch
                     prmChangePLDivtoRE, prmOrderBy)
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -188,8 +188,8 @@ Partial Public Class clsRptPackageFSBatch
                            ByRef inDataset As DataSet, _
                            ByRef sReportName As String, ByRef strGroupName As String, ByRef strReportDesc As String, _
                            Optional ByRef blnIsReport As Boolean = True)
-        ' Exceptions are swallowed here, so a failed procedure call still lets gf_InitializeNCIRpt
-        ' return True, with inDataset left as the empty DataSet it created.
+        ' Exceptions are passed on, so a failed procedure call makes gf_InitializeNCIRpt
+        ' return False with the error message.
         Try
             Dim prmGroupCode As New SqlParameter("@GroupCode", SqlDbType.Int)
             Dim prmFinParent As New SqlParameter("@FinParent", SqlDbType.Int)
@@ -258,6 +258,7 @@ Partial Public Class clsRptPackageFSBatch
             End If
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -311,7 +312,7 @@ Partial Public Class clsRptPackageFSBatch
                            ByRef chkRemoveZero As CheckBox, ByRef chkShowDetail As CheckBox, _
                            ByRef inDataset As DataSet, _
                            ByRef sReportName As String, ByRef strGroupName As String, ByRef strReportDesc As String)
-        ' Exceptions are swallowed here, so gf_InitializeAssoRpt still returns True when the
+        ' Exceptions are passed on, so gf_InitializeAssoRpt returns False when the
         ' procedure call fails.
         Try
             Dim sPrc As String = ""
@@ -346,6 +347,7 @@ Partial Public Class clsRptPackageFSBatch
                                                                   prmShowAcc)
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
