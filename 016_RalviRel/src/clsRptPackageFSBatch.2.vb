@@ -238,6 +238,7 @@ Partial Public Class clsRptPackageFSBatch
             End With
             dgvSummary.RowHeadersVisible = False
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
