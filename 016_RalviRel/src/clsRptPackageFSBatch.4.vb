@@ -126,6 +126,7 @@ Partial Public Class clsRptPackageFSBatch
                                                      ByRef cboPercentageShareholding As DrateTix.FMerge_LookUp, _
                                                      ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
         Try
+            ErrorProvider.Clear()
             gf_ValidateNCI = True
             ' At least one report type must be chosen. All three buttons are marked because no
             ' single one is at fault.
