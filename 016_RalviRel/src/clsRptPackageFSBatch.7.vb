@@ -173,8 +173,11 @@ Partial Public Class clsRptPackageFSBatch
                                 ' its own controls. Nothing is passed for controls that a tab
                                 ' lacks: Tab01–Tab03 have no year-to-period, year-to-quarter,
                                 ' multiple-quarterly or comparison-YTD options, and Tab07 and
-                                ' Tab10 have no format type. The first helper that fails ends the
-                                ' load with False, and later grid rows keep their earlier state.
+                                ' Tab10 have no format type. Each call passes its controls in the
+                                ' slots gf_SaveFPPLOCIDisc saved them from: Tab01–Tab03's comparison
+                                ' button in the multi-YTD slot, and Tab07's level in the details slot.
+                                ' The first helper that fails ends the load with False, and later grid
+                                ' rows keep their earlier state.
                                 Select Case strTabCode
                                     Case "Tab01"
                                         If Not gf_RetrieveFPPLOCIDisc(rds.Tables("dtFPPLOCIDisc"), strTabCode, Nothing, Nothing, RptForm.rdYearToDate1, RptForm.rdAnalysisYearly1, RptForm.rdAnalysisQuarterly1, Nothing, Nothing, RptForm.rdAnalysisComparison1, RptForm.cboLevel1, RptForm.cboDetails1, RptForm.cboFormatType1, RptForm.chkRemoveZero1, RptForm.chkShowDetail1, RptForm.chkCustomDetailTotalOnly1) Then Return False
@@ -234,6 +237,7 @@ Partial Public Class clsRptPackageFSBatch
                     End If
                 Next
             End If
+            Return True
 
         Catch ex As Exception
 
