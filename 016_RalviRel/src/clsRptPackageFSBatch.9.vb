@@ -25,6 +25,8 @@ Partial Public Class clsRptPackageFSBatch
 ByRef sWsDesc As String, ByRef intRow As Integer, _
 ByRef sErrorMsg As String) As Boolean
 
+        Dim appEXL As Microsoft.Office.Interop.Excel.Application = Nothing
+
         Try
 
             gf_InitializeExcel = True
@@ -92,7 +94,7 @@ ByRef sErrorMsg As String) As Boolean
             RptForm.dgvDetails.Rows(intRow).Cells("Progress").Value = 60
 
             Dim IndexMaster As Integer
-            Dim appEXL As New Microsoft.Office.Interop.Excel.Application
+            appEXL = New Microsoft.Office.Interop.Excel.Application
             Dim _xlWorkbook As Microsoft.Office.Interop.Excel.Workbook = appEXL.Workbooks.Open(RptForm.txtImportLocation.Text & "\" & sWsDesc & ".xls")
             appEXL.Visible = False
             ' With IncludeFont off, applying any of this workbook's styles leaves cell fonts
@@ -223,6 +225,7 @@ Line1:
             _xlWorkbook.SaveAs(RptForm.txtImportLocation.Text & "\" & sWsDesc & ".xls")
             ' Quit Excel and release the COM object
             gf_KillExcelProcess(appEXL, _xlWorkbook)
+            appEXL = Nothing
 
             RptForm.dgvDetails.Rows(intRow).Cells("Status").Value = "Copy the worksheet contained in the exported " & sRptDesc & " report Excel file to the master Excel workbook."
             RptForm.dgvDetails.Rows(intRow).Cells("Progress").Value = 80
@@ -314,7 +317,7 @@ Line1:
             End If
 
             If SheetExists Then
-                If intWsID = 1 Then
+                If intWsID = 1 AndAlso sWsID_ <> "" Then
                     Dim xlDelSheet As Microsoft.Office.Interop.Excel.Worksheet = _xlWorkbook_.Sheets.Item(sWsID_)
 
                     'Start - Delete Worksheet
@@ -333,6 +336,7 @@ Line1:
 
             ' Quit Excel and release the COM object
             gf_Kill2ExcelProcess(appEXL, _xlWorkbook, _xlWorkbook_)
+            appEXL = Nothing
 
             ' With chkDoNotRemove checked, the exported .xls is left beside the master.
             If RptForm.chkDoNotRemove.Checked = False Then
@@ -352,6 +356,11 @@ Line1:
             ' sErrorMsg.
             sErrorMsg = ex.Message
             gf_InitializeExcel = False
+            ' Quits any Excel instance still open so its workbooks are not left locked.
+            If appEXL IsNot Nothing Then
+                appEXL.DisplayAlerts = False
+                gf_KillExcelProcess(appEXL, Nothing)
+            End If
         End Try
 
     End Function
