@@ -707,6 +707,8 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
     Public Function gf_ExportTemplate(ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef strImportLocation As String, _
                                       ByRef cboPeriod As FMerge_LookUp, ByRef lblPeriod As Label, _
                                       ByRef sFormName As String) As Boolean
+        Dim xlApp As Microsoft.Office.Interop.Excel.Application = Nothing
+        Dim xlBook As Excel.Workbook = Nothing
         Try
 
             Dim i, iRowCounter, iNumAllCOA As Integer
@@ -715,8 +717,6 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
             Dim lDatasetRule As New DataSet
             Dim missing As Object = System.Reflection.Missing.Value
             Dim sEntityCode, sEntityDesc, sWorksheetName As String
-            Dim xlApp As Microsoft.Office.Interop.Excel.Application
-            Dim xlBook As Excel.Workbook
             Dim xLSheet, xlSheetTo As Excel.Worksheet
             Dim drRow() As DataRow
             Dim j, iAccCodeCount, r As Integer
@@ -795,7 +795,7 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
                                             xlSheetTo.Name = lDatasetRule.Tables(0).Rows(j).Item("WorksheetDescription")
 
                                             'filter datset based on worksheet name
-                                            drRow = lDataset.Tables(0).Select("WorksheetDescription = '" & xlSheetTo.Name & "'")
+                                            drRow = lDataset.Tables(0).Select("WorksheetDescription = '" & xlSheetTo.Name.Replace("'", "''") & "'")
 
                                             'Paste the data
                                             If drRow.Length > 0 Then
@@ -885,6 +885,7 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
             End With
 
         Catch ex As Exception
+            clsExtended.gf_KillExcelProcess(xlApp, xlBook)
             gf_ExportTemplate = False
         End Try
     End Function
@@ -937,8 +938,9 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
                                   ByRef txtStartRow As FMerge_NumberBox, ByRef txtPrefix As FMerge_TextBox, _
                                   ByRef txtMinThres As FMerge_NumberBox, ByRef txtMaxThres As FMerge_NumberBox, _
                                   ByRef sFormName As String) As Boolean
+        Dim i As Integer = -1
         Try
-            Dim i, iAccCodeColumn, iDescColumn, iDebitColumn, iCreditColumn, iSheetCount As Integer
+            Dim iAccCodeColumn, iDescColumn, iDebitColumn, iCreditColumn, iSheetCount As Integer
             Dim dProgressSteps As Double
             Dim sFileName, sEntityCode, sTBPath As String
             Dim sTBDataset As New DataSet
@@ -1043,8 +1045,8 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
                                                 Dim drRow() As DataRow
                                                 Dim drGrpOfRow() As DataRow
                                                 'select use for find accCode(level5 and L4) that not mapping in COA Code 
-                                                drRow = dsRule.Tables(0).Select("worksheetDescription = '" & arrErr(iSheetCount) & "'") 'find Level5 Acccode 
-                                                drGrpOfRow = GrpAccDataset.Tables(0).Select("worksheetDescription = '" & arrErr(iSheetCount) & "'") 'find group AccCode
+                                                drRow = dsRule.Tables(0).Select("worksheetDescription = '" & arrErr(iSheetCount).ToString().Replace("'", "''") & "'") 'find Level5 Acccode 
+                                                drGrpOfRow = GrpAccDataset.Tables(0).Select("worksheetDescription = '" & arrErr(iSheetCount).ToString().Replace("'", "''") & "'") 'find group AccCode
 
                                                 If arrErr(iSheetCount) = "TB" Then
                                                     'Check column number for TB Worksheet
@@ -1232,6 +1234,10 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
             End With
 
         Catch ex As Exception
+            If i >= 0 AndAlso i < dgvDetails.Rows.Count Then
+                pclsTrxFormatTB.gf_ErrorMessageHandling(dgvDetails, i, "ErrorOccur", Nothing)
+            End If
+            gclsError.gf_ErrorHandler(ex, True)
             gf_ConvertTB = False
         End Try
 
@@ -1432,7 +1438,7 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
                                 Dim drRow() As DataRow
                                 Dim iCount As Integer
                                 For iCount = 0 To arrListWorksheetName.Count - 1
-                                    drRow = lDataset.Tables(0).Select("WorksheetDescription = '" & arrListWorksheetName(iCount) & "' ")
+                                    drRow = lDataset.Tables(0).Select("WorksheetDescription = '" & arrListWorksheetName(iCount).ToString().Replace("'", "''") & "' ")
                                     If drRow.Length > 0 Then
                                         listIgnoreWorksheetName.Add(drRow(0).Item("WorksheetDescription"))
                                     Else
@@ -1467,7 +1473,7 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then ' have conve ruling
-                            drRow = .Select("WorksheetDescription = '" & sWorksheetName & "'")
+                            drRow = .Select("WorksheetDescription = '" & sWorksheetName.Replace("'", "''") & "'")
                             If drRow.Length > 0 Then ' have worksheet match on the converting rule
                                 Dim i, m As Integer
                                 For i = 0 To drRow.Length - 1
@@ -1545,7 +1551,7 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
 
                                     Dim drTBGrpOfRow() As DataRow ' tempTB for lev5 otherwise group AccCode
                                     'find matching for credit and debit
-                                    drTBGrpOfRow = mergeExcelDSGroupBy.Tables(0).Select("COA IN (" & sAccCode & ") AND WorksheetName = '" & sWorksheetName & "'")
+                                    drTBGrpOfRow = mergeExcelDSGroupBy.Tables(0).Select("COA IN (" & sAccCode & ") AND WorksheetName = '" & sWorksheetName.Replace("'", "''") & "'")
 
                                     dDiff = 0
 
@@ -1563,7 +1569,7 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
                                                 For k = 0 To .Length - 1
                                                     Dim drAccCode() As DataRow
                                                     sQuery = "Ori_AccCode = '" & drTBGrpOfRow(k).Item(0) & "' AND " _
-                                                                            & "WorksheetDescription = '" & drTBGrpOfRow(k).Item("WorksheetName") & "'"
+                                                                            & "WorksheetDescription = '" & drTBGrpOfRow(k).Item("WorksheetName").ToString().Replace("'", "''") & "'"
 
                                                     drAccCode = GrpAccDataset.Tables(0).Select(sQuery)
 
