@@ -320,7 +320,7 @@ Public Class clsTrxCOAMapExtendBatch : Inherits clsData
                 End If
             End With
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -428,6 +428,7 @@ Public Class clsTrxCOAMapExtendBatch : Inherits clsData
         Dim sTargetEntityFrontCode, sTargetShortDescription As String
         Dim sSourceEntityCode As String
         Dim sRemark As String
+        Dim bTransStarted As Boolean = False
         Try
             If Not CBool(dgvDetail.Rows(intRow).Cells("Select").Value) Then
                 Return False
@@ -486,6 +487,7 @@ Public Class clsTrxCOAMapExtendBatch : Inherits clsData
             Application.DoEvents()
 
             gf_BeginTrans()
+            bTransStarted = True
             'Perform mapping process
             If Not gf_BatchCOAMapExtend_Mapping(sSourceEntityCode, sTargetGroupCode, sTargetEntityCode) Then
                 gf_RollbackTrans()
@@ -554,11 +556,15 @@ Public Class clsTrxCOAMapExtendBatch : Inherits clsData
             End If
 
             gf_CommitTrans()
+            bTransStarted = False
             dgvDetail.Rows(intRow).Cells("Status").Value = "Completed"
             dgvDetail.Rows(intRow).Cells("Progress").Value = 100
             dgvDetail.Rows(intRow).Cells("Status").Style.BackColor = Color.LimeGreen
 
         Catch ex As Exception
+            If bTransStarted Then
+                gf_RollbackTrans()
+            End If
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
             Return False
         End Try
@@ -747,6 +753,9 @@ Public Class clsTrxCOAMapExtendBatch : Inherits clsData
                 End If
                 dgvDetail.Rows(intRow).Cells("Status").Value = sError
                 dgvDetail.Rows(intRow).Cells("Status").Style.BackColor = Color.LightGoldenrodYellow
+            Else
+                dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message
+                dgvDetail.Rows(intRow).Cells("Status").Style.BackColor = Color.LightGoldenrodYellow
             End If
             Return False
         End Try
@@ -884,6 +893,8 @@ Public Class clsTrxCOAMapExtendBatch : Inherits clsData
             End With
         Catch ex As Exception
             gf_ValidatedCOAMapExtend = False
+            dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message
+            dgvDetail.Rows(intRow).Cells("Status").Style.BackColor = Color.LightGoldenrodYellow
         End Try
     End Function
 
