@@ -83,9 +83,11 @@ Public Class clsTrxExtendBatchCommon
                 .Columns("Select").Width = 70
             End With
             dgvSummary.RowHeadersVisible = False
+            gf_dgvInitialize = True
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_dgvInitialize = False
         End Try
 
     End Function
