@@ -402,6 +402,7 @@ Public Class clsTrxLevel4Automation
         Try
             Dim lstrSQL As String
             Dim lExcelDataset, lDataSet As DataSet
+            gf_LoadImportExist = True
 
             lstrSQL = "SELECT * FROM M_Level4Automation WITH (NOLOCK) WHERE GroupCode='" & FMergeBusiness.clsData.GroupId & "'"
             lDataSet = FMergeBusiness.clsConnection.gf_ExecuteDataset(lstrSQL)
@@ -492,7 +493,8 @@ Public Class clsTrxLevel4Automation
 
             RecurTable = Nothing
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_LoadImportExist = False
         End Try
     End Function
 
@@ -870,6 +872,8 @@ Public Class clsTrxLevel4Automation
                             "AccountTypeCode IN ('55', '80') "
                         strReturnValue = "Description"
                     End If
+                Case Else
+                    lstrSQLStatement = "SELECT Fin_AccountTypeCode FROM M_AccountType WITH (NOLOCK) WHERE 1=0"
             End Select
 
             gf_SegmentCategory = FMergeBusiness.clsConnection.gf_ExecuteDataset(lstrSQLStatement)
@@ -1035,7 +1039,7 @@ Public Class clsTrxLevel4Automation
         'Level 3,Level 4
         Dim FinCOALevelThreeCode As New DataColumn("FinCOALevelThreeCode", GetType(System.String))
         dtL4.Columns.Add(FinCOALevelThreeCode)
-        Dim L4Code As New DataColumn("L4Code", GetType(System.String))
+        Dim L4Code As New DataColumn("L4Code", GetType(System.Int32))
         dtL4.Columns.Add(L4Code)
 
         'Export to Excel
@@ -1092,7 +1096,7 @@ Public Class clsTrxLevel4Automation
                 If .Rows.Count > 0 Then
                     For i As Integer = 0 To .Rows.Count - 1
 
-                        If Not FMergeBusiness.clsExtended.IsDBStrNull(.Rows(i).Cells(0).ToString.Replace("'", "''")) = "" Then
+                        If Not FMergeBusiness.clsExtended.IsDBStrNull(.Rows(i).Cells(0).Value) = "" Then
 
                             dgExcel.Rows(i).Cells("Status").Value = "Saving..."
                             dgExcel.Rows(i).Cells("Progress").Value = 0
@@ -1192,10 +1196,11 @@ Public Class clsTrxLevel4Automation
             strFileParents = ""
 
 
-            gf_ExecuteExcel(True, rptViewer, DsExport, strReportName, strDatasetSource, strReportRDLC, strFileParents, strCapability, txtExportLocation.Text, "L4COA")
+            gf_ExportToExcel = gf_ExecuteExcel(True, rptViewer, DsExport, strReportName, strDatasetSource, strReportRDLC, strFileParents, strCapability, txtExportLocation.Text, "L4COA")
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            gf_ExportToExcel = False
         End Try
     End Function
 
@@ -1288,6 +1293,7 @@ Public Class clsTrxLevel4Automation
         outputStream = New FileStream(strFileName, FileMode.Create)
         Try
             outputStream.Write(Bytes, 0, Bytes.Length)
+            Return True
         Catch ex As Exception
             Return False
         Finally
@@ -1333,7 +1339,7 @@ Public Class clsTrxLevel4Automation
 
 
                             Dim L4Code As String = .Rows(i).Cells("L3Code").Value + _
-                                                    CStr(.Rows(i).Cells("L4EndCode").Value)
+                                                    CStr(.Rows(i).Cells("L4EndCode").Value).PadLeft(3, "0"c)
 
                             lparamGroupCode.Value = FMergeBusiness.clsData.GroupId
                             lparamCOA_Code.Value = L4Code
