@@ -488,7 +488,7 @@ Public Class clsTrxUpdateJrNoBatch
             dtsDisplay = Nothing
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -530,7 +530,7 @@ Public Class clsTrxUpdateJrNoBatch
             End With
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -953,14 +953,16 @@ Public Class clsTrxUpdateJrNoBatch
                             If .Tables.Count > 0 Then
                                 With .Tables(0)
                                     If .Rows.Count > 0 Then
-                                        sRemarksJournalCode = .Rows(0).Item("Fin_JournalCode")
-                                        sRemarksRemarks = .Rows(0).Item("Remarks")
-                                        sRemarksRemarks = sRemarksRemarks.Replace(sJournalNo, sNewJournalNo)
-                                        sRemarksRemarks = sRemarksRemarks.Replace("'", "''")
+                                        For j As Integer = 0 To .Rows.Count - 1
+                                            sRemarksJournalCode = .Rows(j).Item("Fin_JournalCode")
+                                            sRemarksRemarks = .Rows(j).Item("Remarks")
+                                            sRemarksRemarks = sRemarksRemarks.Replace(sJournalNo, sNewJournalNo)
+                                            sRemarksRemarks = sRemarksRemarks.Replace("'", "''")
 
-                                        sTrxSql = "UPDATE Trx_Journal_Main SET Remarks = '" & sRemarksRemarks & _
-                                                  "' WHERE Fin_JournalCode = '" & sRemarksJournalCode & "'"
-                                        FMergeBusiness.clsConnection.gf_ExecuteDataset(sTrxSql)
+                                            sTrxSql = "UPDATE Trx_Journal_Main SET Remarks = '" & sRemarksRemarks & _
+                                                      "' WHERE Fin_JournalCode = '" & sRemarksJournalCode & "'"
+                                            FMergeBusiness.clsConnection.gf_ExecuteDataset(sTrxSql)
+                                        Next
                                     End If
                                 End With
                             End If
@@ -968,8 +970,8 @@ Public Class clsTrxUpdateJrNoBatch
 
                         sTrxSql = "SELECT * FROM Trx_Budget_Journal_Main WITH (NOLOCK) WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND " & _
                                   "      (Remarks LIKE '%" & sOldJrNo & "%' OR Remarks LIKE '% " & sOldJrNo & " %' OR " & _
-                                  "       Remarks LIKE '% " & sOldJrNo & "' OR MainJEJournalNo = '%" & sOldJrNo & "%' OR " & _
-                                  "       MainJEJournalNo = '% " & sOldJrNo & " %' OR MainJEJournalNo = '% " & sOldJrNo & "%')"
+                                  "       Remarks LIKE '% " & sOldJrNo & "' OR MainJEJournalNo LIKE '%" & sOldJrNo & "%' OR " & _
+                                  "       MainJEJournalNo LIKE '% " & sOldJrNo & " %' OR MainJEJournalNo LIKE '% " & sOldJrNo & "%')"
 
                         dtsSearch.Dispose()
                         dtsSearch = FMergeBusiness.clsConnection.gf_NewExecuteDataset(sTrxSql)
@@ -1036,8 +1038,8 @@ Public Class clsTrxUpdateJrNoBatch
                     'Budgeting Entry - Remarks & MainJEJournal
                     sTrxSql = "SELECT * FROM Trx_Budget_Journal_Main WITH (NOLOCK) WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND " & _
                               "      (Remarks LIKE '%" & sOldJrNo & "%' OR Remarks LIKE '% " & sOldJrNo & " %' OR " & _
-                              "       Remarks LIKE '% " & sOldJrNo & "' OR MainJEJournalNo = '%" & sOldJrNo & "%' OR " & _
-                              "       MainJEJournalNo = '% " & sOldJrNo & " %' OR MainJEJournalNo = '% " & sOldJrNo & "%')"
+                              "       Remarks LIKE '% " & sOldJrNo & "' OR MainJEJournalNo LIKE '%" & sOldJrNo & "%' OR " & _
+                              "       MainJEJournalNo LIKE '% " & sOldJrNo & " %' OR MainJEJournalNo LIKE '% " & sOldJrNo & "%')"
 
                     dtsSearch = FMergeBusiness.clsConnection.gf_NewExecuteDataset(sTrxSql)
                     With dtsSearch
@@ -1087,15 +1089,17 @@ Public Class clsTrxUpdateJrNoBatch
                         If .Tables.Count > 0 Then
                             With .Tables(0)
                                 If .Rows.Count > 0 Then
-                                    sAuditFinAuditAdjCode = .Rows(0).Item("Fin_AuditAdjustmentCode")
-                                    sAuditRemarks = .Rows(0).Item("Remarks")
-                                    sAuditRemarks = sAuditRemarks.Replace(sJournalNo, sNewJournalNo)
+                                    For j As Integer = 0 To .Rows.Count - 1
+                                        sAuditFinAuditAdjCode = .Rows(j).Item("Fin_AuditAdjustmentCode")
+                                        sAuditRemarks = .Rows(j).Item("Remarks")
+                                        sAuditRemarks = sAuditRemarks.Replace(sJournalNo, sNewJournalNo)
 
-                                    sAuditRemarks = sAuditRemarks.Replace("'", "''")
+                                        sAuditRemarks = sAuditRemarks.Replace("'", "''")
 
-                                    sTrxSql = "UPDATE Trx_AuditAdjustment_Main SET Remarks = '" & sAuditRemarks & _
-                                              "' WHERE Fin_AuditAdjustmentCode = '" & sAuditFinAuditAdjCode & "'"
-                                    FMergeBusiness.clsConnection.gf_ExecuteDataset(sTrxSql)
+                                        sTrxSql = "UPDATE Trx_AuditAdjustment_Main SET Remarks = '" & sAuditRemarks & _
+                                                  "' WHERE Fin_AuditAdjustmentCode = '" & sAuditFinAuditAdjCode & "'"
+                                        FMergeBusiness.clsConnection.gf_ExecuteDataset(sTrxSql)
+                                    Next
                                 End If
                             End With
                         End If
