@@ -373,7 +373,7 @@ Public Class clsWMapping
 	End Function
 
 	Public Function gf_SaveRecord(ByRef sGroupCode As String) As Boolean
-		Dim iCount As Integer
+		Dim iCount, iGroupCode As Integer
 		Dim lDataSet As DataSet
 		Dim sSQLStr As String
 		Try
@@ -394,6 +394,7 @@ Public Class clsWMapping
 				End If
 			End With
 			If iCount = 0 Then gf_SaveRecord = False : Exit Function
+			iGroupCode = iCount
 
 
 			'<Have group code but not compare with user selection group code, if not equal to upudate>
@@ -412,7 +413,7 @@ Public Class clsWMapping
 				End If
 			End With
 			If iCount = 0 Then gf_SaveRecord = False : Exit Function
-			If iCount <> sGroupCode Then
+			If iGroupCode <> sGroupCode Then
 				sSQLStr = "UPDATE Trx_COAMapping SET GroupCode = '" & sGroupCode & "'"
 				FMergeBusiness.clsConnection.gf_ExecuteDataset(sSQLStr)
 			End If
@@ -483,6 +484,12 @@ Public Class clsWMapping
 				End If
 			End With
 		Catch ex As Exception
+			If dgvMapping.SelectedCells.Count > 0 Then
+				dgvMapping.Item(3, dgvMapping.SelectedCells(0).RowIndex).Tag = ""
+				dgvMapping.Item(3, dgvMapping.SelectedCells(0).RowIndex).Value = ""
+			End If
+			' A failed query was already reported by gf_RetrieveRecord, which then returns Nothing.
+			If lDataset IsNot Nothing Then gclsError.gf_ErrorHandler(ex, True)
 		End Try
 	End Sub
 
