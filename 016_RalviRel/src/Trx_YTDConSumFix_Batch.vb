@@ -218,7 +218,12 @@ Public Class Trx_YTDConSumFix_Batch
         .Rows(iRowIndex).Cells("Progress").Value += 25
         System.Windows.Forms.Application.DoEvents()
 
-        pclsYTDConSumFixBatch.gf_SaveRecord(Me.dgvDetails, iRowIndex)
+        If Not pclsYTDConSumFixBatch.gf_SaveRecord(Me.dgvDetails, iRowIndex) Then
+          .Rows(iRowIndex).Cells("Progress").Value = 0
+          .Rows(iRowIndex).Cells("Status").Value = "Process failed."
+          .Rows(iRowIndex).Cells("Status").Style.BackColor = Color.LightGoldenrodYellow
+          Exit Sub
+        End If
 
         ' These values are read after the save, so the audit entry holds what the grid shows once
         ' the row is saved.

@@ -266,8 +266,10 @@ Public Class clsYTDConSumFixBatch
             objFinParam.Value = sEntity
             objCOAParam.Value = sFinancialYear
             clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sProcName, objGrpParam, objSubGroupParam, objEntityParam, objFinParam, objCOAParam)
+            Return True
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
+            Return False
         End Try
     End Function
 
