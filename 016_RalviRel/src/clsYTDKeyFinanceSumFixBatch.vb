@@ -259,8 +259,8 @@ Public Class clsYTDKeyFinanceSumFixBatch
             'Retrieve key based on Reporting Comp
             With dgDetailEntry
                 If .Rows.Count > 0 Then
-                    ReportingCode = .Rows(iRowIndex).Cells.Item("Fin_BI_ReportingCode").Value
-                    EntityCode = .Rows(iRowIndex).Cells.Item("EntityCode").Value
+                    If Not IsDBNull(.Rows(iRowIndex).Cells.Item("Fin_BI_ReportingCode").Value) Then ReportingCode = .Rows(iRowIndex).Cells.Item("Fin_BI_ReportingCode").Value
+                    If Not IsDBNull(.Rows(iRowIndex).Cells.Item("EntityCode").Value) Then EntityCode = .Rows(iRowIndex).Cells.Item("EntityCode").Value
                     FiscalYearCode = .Rows(iRowIndex).Cells.Item("Fin_Year_Code").Value
                     COACode = .Rows(iRowIndex).Cells.Item("COA_Code").Tag
                 End If
@@ -299,9 +299,10 @@ Public Class clsYTDKeyFinanceSumFixBatch
                & " WHERE Fin_BI_KeyFinance_Summary_Code = @SummaryCode"
             Call clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.Text, sql, _
                     New SqlClient.SqlParameter("@SummaryCode", Fin_BI_KeyFinance_Summary_Code & ""))
+            Return True
 
         Catch ex As Exception
-
+            Call gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 #End Region
