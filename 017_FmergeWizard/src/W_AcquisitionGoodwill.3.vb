@@ -77,30 +77,30 @@ Partial Public Class W_AcquisitionGoodwill
                             If Me.Text.ToLower().Contains("piecemeal") = False Then
                                 ' The initialisers take a DateTimePicker, so a temporary one
                                 ' carries the row's date and is disposed afterwards.
-                                Dim dtpAcqDate As New DateTimePicker
-                                Dim strPreAcqType As String = ""
-                                Dim strEntityHistoryCode As String = ""
-                                dtpAcqDate.Value = CDate(dgAcquisitionI.Rows(e.RowIndex).Cells("Trx_Date").Value)
-                                strPreAcqType = CStr(dgAcquisitionI.Rows(e.RowIndex).Cells("PreAcqType").Value)
-                                strEntityHistoryCode = CStr(dgAcquisitionI.Rows(e.RowIndex).Cells("EntityHistoryCode").Value)
-                                pclsWAcquisitionGoodwill.gf_IntializeForm(cboEntity, dtpAcqDate, strPreAcqType, numAcqRate)
-                                pclsWProcessOBTB.gf_WizardAcqInitialize(dgAcquisitionII, cboEntity, dtpAcqDate, strPreAcqType, numAcqRate.Text, "", strEntityHistoryCode)
+                                Using dtpAcqDate As New DateTimePicker
+                                    Dim strPreAcqType As String = ""
+                                    Dim strEntityHistoryCode As String = ""
+                                    dtpAcqDate.Value = CDate(dgAcquisitionI.Rows(e.RowIndex).Cells("Trx_Date").Value)
+                                    strPreAcqType = CStr(dgAcquisitionI.Rows(e.RowIndex).Cells("PreAcqType").Value)
+                                    strEntityHistoryCode = CStr(dgAcquisitionI.Rows(e.RowIndex).Cells("EntityHistoryCode").Value)
+                                    pclsWAcquisitionGoodwill.gf_IntializeForm(cboEntity, dtpAcqDate, strPreAcqType, numAcqRate)
+                                    pclsWProcessOBTB.gf_WizardAcqInitialize(dgAcquisitionII, cboEntity, dtpAcqDate, strPreAcqType, numAcqRate.Text, "", strEntityHistoryCode)
 
-                                ' Rate, Debit and Credit are locked because numAcqRate_TextChanged
-                                ' derives them from the acquisition rate.
-                                With dgAcquisitionII
-                                    .Columns("Rate").ReadOnly = True
-                                    .Columns("Debit").ReadOnly = True
-                                    .Columns("Credit").ReadOnly = True
-                                End With
-                                dtpAcqDate.Dispose()
+                                    ' Rate, Debit and Credit are locked because numAcqRate_TextChanged
+                                    ' derives them from the acquisition rate.
+                                    With dgAcquisitionII
+                                        .Columns("Rate").ReadOnly = True
+                                        .Columns("Debit").ReadOnly = True
+                                        .Columns("Credit").ReadOnly = True
+                                    End With
+                                End Using
                             End If
                         End If
                     End If
 
             End Select
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
