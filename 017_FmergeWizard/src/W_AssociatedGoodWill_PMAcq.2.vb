@@ -42,7 +42,7 @@ Partial Public Class W_AssociatedGoodwill
         WizardStep0.IsCancel = True
     End Sub
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
-
+        Dim blnInTrans As Boolean = False
         Try
             ' Without the GrpRestructuring process right the page stays open and nothing is
             ' written.
@@ -52,6 +52,7 @@ Partial Public Class W_AssociatedGoodwill
             End If
             ' The reversal and both saves share this transaction until the commit.
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
             Dim strPeriod As String
             Dim pstrModuleTypeX As String = ""
             Dim pstrRelatedIDX As String = ""
@@ -85,6 +86,7 @@ Partial Public Class W_AssociatedGoodwill
                                         0, "", False, "", 0)
 
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             'Audit Trail
             Dim pdatPeriodOfFrom As String = ""
@@ -103,7 +105,9 @@ Partial Public Class W_AssociatedGoodwill
             Me.Close()
 
         Catch ex As Exception
-
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
+            Me.WizardProgress.IsValidating = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
