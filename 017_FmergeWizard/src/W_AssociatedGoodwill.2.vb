@@ -85,7 +85,7 @@ Partial Public Class W_AssociatedGoodwill
     Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboEntity.Validating
         ' The rates are read for whatever period is in cboPeriod at this moment. Choosing the
         ' entity before the period loads rates for the earlier period.
-        gf_RetrieveCurrency(cboEntity, numClosingRate, numClosingCode, numClosingDesc, cboPeriod, "Average")
+        gf_RetrieveCurrency(cboEntity, numClosingRate, numClosingCode, numClosingDesc, cboPeriod, "Closing")
         gf_RetrieveCurrency(cboEntity, numAvrRate, numAvrCode, numAvrDesc, cboPeriod, "Average")
     End Sub
     Private Sub cboLookUp_DataCompleteBinding(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs)
