@@ -180,7 +180,7 @@ Partial Public Class W_AssociatedGoodwill
                 ErrorProvider.SetError(numShareholding, resourcesError.GetString("InvalidTotSharedIssued"))
                 WizardShareIssue.IsValidating = False
             Else
-                WizardInvestment.IsValidating = True
+                WizardShareIssue.IsValidating = True
                 WizardStep0.NextTo(WizardAcquisitionI)
                 WizardStep0.IsCancel = True
             End If
@@ -343,7 +343,7 @@ Partial Public Class W_AssociatedGoodwill
             dtpPeriodTo.Dispose()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -357,8 +357,8 @@ Partial Public Class W_AssociatedGoodwill
             ' At least one detail row must exist for the chosen trial balance before accounts can
             ' be picked.
             If dgAcquisitionII.RowCount = 0 Then
-                ErrorProvider.SetError(dgAcquisitionI, resourcesError.GetString("W_AcquisitionGoodWillTB"))
-                WizardAcquisitionI.IsValidating = False
+                ErrorProvider.SetError(dgAcquisitionII, resourcesError.GetString("W_AcquisitionGoodWillTB"))
+                WizardAcquisitionII.IsValidating = False
             Else
                 WizardAcquisitionII.IsValidating = True
                 WizardStep0.NextTo(WizardCOA)
