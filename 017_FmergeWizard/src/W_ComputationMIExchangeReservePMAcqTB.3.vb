@@ -161,7 +161,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
                 ErrorProvider.SetError(Me.numShareholding, resourcesError.GetString("InvalidTotSharedIssued"))
                 Me.WizardShareIssue.IsValidating = False
             Else
-                Me.WizardInvestment.IsValidating = True
+                Me.WizardShareIssue.IsValidating = True
                 WizardStep0.NextTo(Me.WizardAcquisitionI)
                 WizardStep0.IsCancel = True
             End If
@@ -305,8 +305,8 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
             ' The disposal grid must have at least one row before the trial balance pages are
             ' reached.
             If dgAcquisitionII.RowCount = 0 Then
-                ErrorProvider.SetError(Me.dgAcquisitionI, resourcesError.GetString("W_AcquisitionGoodWillTB"))
-                Me.WizardAcquisitionI.IsValidating = False
+                ErrorProvider.SetError(Me.dgAcquisitionII, resourcesError.GetString("W_AcquisitionGoodWillTB"))
+                Me.WizardAcquisitionII.IsValidating = False
             Else
                 Me.WizardAcquisitionII.IsValidating = True
                 WizardStep0.NextTo(Me.WizardTrialBalance)
