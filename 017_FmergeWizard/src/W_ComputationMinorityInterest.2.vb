@@ -82,9 +82,8 @@ Partial Public Class W_ComputationMinorityInterest
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
         Dim intResultCode As Integer
 
-        ' The selected period's Fin_Period_Code must convert to an Integer. CInt raises an
-        ' exception if the value is not numeric.
-        intResultCode = CInt(cboPeriod.Text("Fin_Period_Code"))
+        ' With no period chosen, Fin_Period_Code is empty and the date is left as it is.
+        If Not Integer.TryParse(cboPeriod.Text("Fin_Period_Code"), intResultCode) Then Exit Sub
         ' Each time focus leaves the period lookup, the date is overwritten with that period's end
         ' date. This replaces the value set during Load.
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(intResultCode, "EndDate")
