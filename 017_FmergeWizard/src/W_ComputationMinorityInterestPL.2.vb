@@ -66,6 +66,8 @@ Partial Public Class W_ComputationMinorityInterestPL
             bln_AllowView = clsData.gf_ValidateAllowViewForm("GrpRestructuring", clsData.UserGroupId, False)
             If bln_AllowView = False Then Me.Close()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            Me.Close()
         End Try
     End Sub
     ''' <summary>
