@@ -28,7 +28,7 @@ Public Class W_DeleteMonthlyAssociateTB
             End With
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
@@ -100,21 +100,31 @@ Public Class W_DeleteMonthlyAssociateTB
                 ' With nothing ticked the click is ignored, and no message is shown.
                 If iCount = 0 Then Exit Sub
 
+                'Display the Progress Bar Interface
+                WizardInvisible()
+                With Me.grpProgress
+                    .Visible = True
+                    .Dock = DockStyle.Fill
+                    .BackColor = Color.Transparent
+                End With
+                Me.Refresh()
+
                 'Delete Selected PreAcq TB
                 If pclsWProcessAssociateTB.gf_DeleteSelectedMonthlyTB(Me.dgvPreAcqList, Me.cboEntity, Me.cboEntity.Text("Fin_Entity_Main_Code"), Me.ProgressBarCOA, Me.Name) = True Then
-
-                    'Display the Progress Bar Interface
-                    With Me.grpProgress
-                        .Visible = True
-                        .Dock = DockStyle.Fill
-                        .BackColor = Color.Transparent
-                    End With
 
                     ' WizardInvisible also hides grpProgress, so once the delete returns only the
                     ' Finished page stays visible.
                     WizardInvisible()
 
                     With Me.grpFinished
+                        .Visible = True
+                        .Dock = DockStyle.Fill
+                        .BackColor = Color.Transparent
+                    End With
+
+                Else
+                    WizardInvisible()
+                    With Me.grpbPreAcqDateList
                         .Visible = True
                         .Dock = DockStyle.Fill
                         .BackColor = Color.Transparent
