@@ -112,9 +112,8 @@ Partial Public Class W_DisposalGainLoss
                                      cboRealised, cboOtherIncome, numGainLossDisposal, numPercentage, nAmount, _
                                      txtGainLossRemeaurement, txtPostAcqEquityInterest, cboOtherGoodwill, numOtherGoodwill, _
                                      numOtherGoodwillTax, numOtherGoodwillNCI, cboInvestmentAssociates, numRemainTotalGainRemeasurementAmt)
-                ' CDbl throws on empty or non-numeric text, which skips the rest of the handler,
-                ' including the reserve figure below.
-                numGoodwillAcquisition = CDbl(txtGoodwillOnAcquisition.Text) * -1
+                ' A blank goodwill box is read as zero, like the other numeric boxes.
+                numGoodwillAcquisition = clsExtended.IsDBNumberNull(txtGoodwillOnAcquisition.Text) * -1
                 .gf_IntializeForm(numDisposalProceed, txtDisposalProceed, txtCostofInvestment, _
                                   numInvestmentCost, txtDisposalCompany, dgResult, _
                                   txtAcquisition, cboOtherIncome, txtAmortised, numAmortised, _
