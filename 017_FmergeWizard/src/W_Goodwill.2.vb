@@ -191,11 +191,11 @@ Partial Public Class W_Goodwill
                 End With
             Else
                 ' With balance select-all unticked, the grid is validated before compute rows are
-                ' cleared. On failure an error is shown and the tick box is reset.
+                ' ticked. On failure an error is shown and the tick box is reset.
                 If pclsWGoodwill.gf_Validate(dgAcquisition) = True Then
                     With Me.dgAcquisition
                         For intRow = 0 To (dgAcquisition.Rows.Count - 1)
-                            .Rows(intRow).Cells("ComputeGoodwill").Value = False
+                            .Rows(intRow).Cells("ComputeGoodwill").Value = True
                         Next
                     End With
                 Else
@@ -274,7 +274,7 @@ Partial Public Class W_Goodwill
                 If pclsWGoodwill.gf_Validate(dgDisposal) = True Then
                     With Me.dgDisposal
                         For intRow = 0 To (dgDisposal.Rows.Count - 1)
-                            .Rows(intRow).Cells("ComputeGoodwill").Value = False
+                            .Rows(intRow).Cells("ComputeGoodwill").Value = True
                         Next
                     End With
                 Else
