@@ -57,10 +57,12 @@ Partial Public Class W_Goodwill
                 End With
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
     Private Sub WizardProgress_CloseFromNext(ByVal sender As System.Object, ByVal e As PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             ErrorProvider.Clear()
             strStatus = "WizardProgress_CloseFromNext"
@@ -83,6 +85,7 @@ Partial Public Class W_Goodwill
 
             'Start Transaction
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
 
             'SaveGoodwill
             Dim strGoodwillNo As String = ""
@@ -132,6 +135,7 @@ Partial Public Class W_Goodwill
 
             'Commit Transaction
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             ' The page is marked valid only after the commit.
             WizardProgress.IsValidating = True
@@ -183,6 +187,11 @@ Partial Public Class W_Goodwill
                 End If
             End If
         Catch ex As Exception
+            If blnInTrans Then
+                clsConnection.gf_RollbackTrans()
+            End If
+            WizardProgress.IsValidating = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
