@@ -388,7 +388,8 @@ Public Class W_MIForeignExchangeReserve
             End If
 
         Catch ex As Exception
-
+            WizardProgress.IsValidating = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
 
