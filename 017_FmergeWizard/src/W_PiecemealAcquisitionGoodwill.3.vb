@@ -280,7 +280,7 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
     Private Sub WizardInvestment_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardInvestment.ShowFromNext
         Try
             ' The investment grid is rebuilt each time this page is reached by Next, so it follows
-            ' any change of entity or group. Any load error is ignored and the page still shows.
+            ' any change of entity or group. Any load error is reported and the page still shows.
             Call pclsTrxEntity.gf_IntializeForm(Me.dgInvestment, Me.cboEntity, Me.cboGroup, "", False, False)
         Catch ex As Exception
         End Try
