@@ -361,7 +361,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
             WizardCOA.IsValidating = True
 
             If Me.cboGain.Text = "" Then
-                ErrorProvider.SetError(Me.cboGain, clsError.resourcesError.GetString(""))
+                ErrorProvider.SetError(Me.cboGain, clsError.resourcesError.GetString("NoLevelFourCOA"))
                 WizardCOA.IsValidating = False
                 Exit Sub
             End If
@@ -383,10 +383,10 @@ Partial Public Class W_PiecemealAssociatedDisposal
             ErrorProvider.Clear()
             WizardMethod.IsValidating = True
             ' A blank investment, profit and loss or tax account blocks the step. The message
-            ' depends on the form name, and the mark is placed on cboGroup.
+            ' depends on the transaction type, and the mark is placed on cboGroup.
             If Me.cboInvestmentCOA.Text.Trim = "" Or Me.cboPnlCOA.Text.Trim = "" Or Me.cboTaxCOA.Text.Trim = "" Then
                 Dim strCOA As String = ""
-                If Me.Name = "W_ProcessAssociate" Then
+                If Me.rbtnAssociates.Checked Then
                     strCOA = clsError.resourcesError.GetString("MissingAssociatesCOA")
                 Else
                     strCOA = clsError.resourcesError.GetString("MissingJVEquityCOA")
