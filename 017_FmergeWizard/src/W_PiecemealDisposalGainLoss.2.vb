@@ -263,11 +263,11 @@ Partial Public Class W_PiecemealDisposalGainLoss
     ''' <summary>
     ''' Column 5 is the tick box of a historical acquisition row. Only ticking it does anything, and
     ''' only when dgAcquisitionII already has rows; unticking leaves the grid and the rates as they
-    ''' are. Any exception is dropped without a message.
+    ''' are. Any exception is shown in a message box.
     ''' </summary>
     Private Sub dgAcquisitionI_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgAcquisitionI.CellValidated
         Dim lint_counter As Integer
-        Dim ldtp_Investment As System.Windows.Forms.DateTimePicker
+        Dim ldtp_Investment As System.Windows.Forms.DateTimePicker = Nothing
         Dim lstr_PreAcqType As String, lstr_EntityHistoryCode As String
 
         Try
@@ -336,7 +336,8 @@ Partial Public Class W_PiecemealDisposalGainLoss
                     End If
             End Select
         Catch ex As Exception
-
+            If ldtp_Investment IsNot Nothing Then ldtp_Investment.Dispose()
+            MsgBox(ex.Message)
         End Try
     End Sub
 
