@@ -240,7 +240,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
                     WizardShareIssue.IsValidating = False
                     Exit Sub
                 End If
-                WizardInvestment.IsValidating = True
+                WizardShareIssue.IsValidating = True
                 WizardStep0.NextTo(WizardAcquisitionI)
                 WizardStep0.IsCancel = True
 
@@ -319,10 +319,10 @@ Partial Public Class W_PiecemealDisposalGainLoss
         End Sub
 
         Private Sub WizardAcquisitionII_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardAcquisitionII.ShowFromNext
+            Dim AcqDate As New DateTimePicker
             Try
 
 
-                Dim AcqDate As New DateTimePicker
                 Dim iAcqRow As Integer = 0
                 Dim sEntityHistory As String = ""
 
@@ -399,7 +399,8 @@ Partial Public Class W_PiecemealDisposalGainLoss
                 AcqDate.Dispose()
 
             Catch ex As Exception
-
+                AcqDate.Dispose()
+                MessageBox.Show(ex.Message)
             End Try
         End Sub
 
