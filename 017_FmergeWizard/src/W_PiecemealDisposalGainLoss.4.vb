@@ -11,13 +11,13 @@ Partial Public Class W_PiecemealDisposalGainLoss
         Try
 
             'Check Both closing rate ,average rate 
-            If CDbl(numAcqClosingRate.Text) <= 0 Then
+            If Not IsNumeric(numAcqClosingRate.Text) OrElse CDbl(numAcqClosingRate.Text) <= 0 Then
                 ErrorProvider.SetError(numAcqClosingRate, resourcesError.GetString("InvalidForex"))
                 WizardAcquisitionII.IsValidating = False
                 Exit Sub
             End If
 
-            If CDbl(numAcqAvrRate.Text) <= 0 Then
+            If Not IsNumeric(numAcqAvrRate.Text) OrElse CDbl(numAcqAvrRate.Text) <= 0 Then
                 ErrorProvider.SetError(numAcqAvrRate, resourcesError.GetString("InvalidForex"))
                 WizardAcquisitionII.IsValidating = False
                 Exit Sub
@@ -32,7 +32,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
             'Check count of DataGrid 
             If dgAcquisitionII.RowCount = 0 Then
                 ErrorProvider.SetError(dgAcquisitionII, resourcesError.GetString("W_AcquisitionGoodWillTB"))
-                WizardAcquisitionI.IsValidating = False
+                WizardAcquisitionII.IsValidating = False
 
                 Exit Sub
             End If
