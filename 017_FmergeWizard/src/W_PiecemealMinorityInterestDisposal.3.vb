@@ -230,7 +230,7 @@ Partial Public Class W_PiecemealMinorityInterestDisposal
                     Exit Sub
                 End If
             End If
-            WizardInvestment.IsValidating = True
+            WizardShareIssue.IsValidating = True
             WizardStep0.NextTo(WizardAcquisitionI)
             WizardStep0.IsCancel = True
         Catch ex As Exception
@@ -289,8 +289,8 @@ Partial Public Class W_PiecemealMinorityInterestDisposal
     End Sub
 
     Private Sub WizardAcquisitionII_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardAcquisitionII.ShowFromNext
+        Dim dtpPeriod As DateTimePicker = Nothing
         Try
-            Dim dtpPeriod As DateTimePicker
             Dim strDispType As String
             Dim intRow As Integer
 
@@ -321,6 +321,8 @@ Partial Public Class W_PiecemealMinorityInterestDisposal
             dgAcquisitionII.Columns("Rate").Visible = False
             dtpPeriod.Dispose()
         Catch ex As Exception
+            If dtpPeriod IsNot Nothing Then dtpPeriod.Dispose()
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub WizardAcquisitionII_CloseFromBack(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionII.CloseFromBack
@@ -332,8 +334,8 @@ Partial Public Class W_PiecemealMinorityInterestDisposal
         Try
             ' An empty account grid blocks Next.
             If dgAcquisitionII.RowCount = 0 Then
-                ErrorProvider.SetError(dgAcquisitionI, resourcesError.GetString("W_AcquisitionGoodWillTB"))
-                WizardAcquisitionI.IsValidating = False
+                ErrorProvider.SetError(dgAcquisitionII, resourcesError.GetString("W_AcquisitionGoodWillTB"))
+                WizardAcquisitionII.IsValidating = False
                 Exit Sub
             End If
 
