@@ -466,7 +466,7 @@ Partial Public Class W_PiecemealOtherInvestmentDisposal
             ErrorProvider.Clear()
             WizardCOA.IsValidating = True
             If cboGain.Text = "" Then
-                ErrorProvider.SetError(cboGain, resourcesError.GetString(""))
+                ErrorProvider.SetError(cboGain, resourcesError.GetString("NoLevelFourCOA"))
                 WizardCOA.IsValidating = False
             Else
                 WizardStep0.NextTo(WizardProgress)
