@@ -91,8 +91,8 @@ Partial Public Class W_ProcessAssociateDisposal
 
     Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboEntity.Validating
         ' The closing and average rates depend on both the entity and the chosen period. They are
-        ' read when the entity loses focus, and the import checks in step 2 require both to be
-        ' above zero.
+        ' read when the entity or the period loses focus, and the import checks in step 2 require
+        ' both to be above zero.
         Call clsExtended.gf_RetrieveCurrency(cboEntity, txtCurRate, txtCurCode, txtCurDesc, cboPeriod, "Closing")
         Call clsExtended.gf_RetrieveCurrency(cboEntity, txtPLCurRate, txtPLCurCode, txtPLCurDesc, cboPeriod, "Average")
     End Sub
@@ -100,6 +100,8 @@ Partial Public Class W_ProcessAssociateDisposal
     Private Sub cboPeriod_Validating(ByVal sender As [Object], ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
         ' The journal date defaults to the end date of the chosen period.
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(CInt(Me.cboPeriod.Text("Fin_Period_Code")), "EndDate")
+        Call clsExtended.gf_RetrieveCurrency(cboEntity, txtCurRate, txtCurCode, txtCurDesc, cboPeriod, "Closing")
+        Call clsExtended.gf_RetrieveCurrency(cboEntity, txtPLCurRate, txtPLCurCode, txtPLCurDesc, cboPeriod, "Average")
     End Sub
 
     Private Sub dgSubsidiary_CellValidated(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgSubsidiary.CellValidated
@@ -137,17 +139,15 @@ Partial Public Class W_ProcessAssociateDisposal
 
         Select Case e.ColumnIndex
             Case 5 'bSelected
-                ' The total is rebuilt only when the edited row ends up ticked. Unticking a row
-                ' leaves the last shown total in place.
-                If dgShareholding.Rows(e.RowIndex).Cells(5).Value Then
-                    numShareholding.Text = 0
-                    For ictr = 0 To dgShareholding.RowCount - 1
-                        If dgShareholding.Rows(ictr).Cells(5).Value Then
-                            numShareholding.Text += CDbl(dgShareholding.Rows(ictr).Cells("TotalShareIssued").Value)
-                            numShareholding.Text = clsExtended.FormatNumber(numShareholding.Text, False)
-                        End If
-                    Next
-                End If
+                ' The total is rebuilt from every ticked row whenever a tick changes, so
+                ' unticking a row drops it from the total.
+                numShareholding.Text = 0
+                For ictr = 0 To dgShareholding.RowCount - 1
+                    If dgShareholding.Rows(ictr).Cells(5).Value Then
+                        numShareholding.Text += CDbl(dgShareholding.Rows(ictr).Cells("TotalShareIssued").Value)
+                        numShareholding.Text = clsExtended.FormatNumber(numShareholding.Text, False)
+                    End If
+                Next
         End Select
     End Sub
 
@@ -307,8 +307,8 @@ Partial Public Class W_ProcessAssociateDisposal
             Exit Sub
         ElseIf Me.cboInvestmentCOA.Text.Trim = "" Or Me.cboPnlCOA.Text.Trim = "" Or Me.cboTaxCOA.Text.Trim = "" Then
             sMsg = ""
-            ' The message is chosen by form name. Any other name gets the joint venture message.
-            If Me.Name = "W_ProcessAssociate" Then
+            ' The message follows the chosen transaction type.
+            If rbtnAssociates.Checked Then
                 sMsg = clsError.resourcesError.GetString("MissingAssociatesCOA")
             Else
                 sMsg = clsError.resourcesError.GetString("MissingJVEquityCOA")
