@@ -90,12 +90,12 @@ Public Class W_ProcessAssociateMTB
                     End If
 
                     'Check current rate cannot be zero
-                    If CDbl(txtCurRate.Text) <= 0 Then
+                    If Not IsNumeric(txtCurRate.Text) OrElse CDbl(txtCurRate.Text) <= 0 Then
                         Me.ErrorProvider.SetError(txtCurRate, resourcesError.GetString("InvalidForex"))
                         Exit Sub
                     End If
 
-                    If CDbl(txtPLCurRate.Text) <= 0 Then
+                    If Not IsNumeric(txtPLCurRate.Text) OrElse CDbl(txtPLCurRate.Text) <= 0 Then
                         Me.ErrorProvider.SetError(txtPLCurRate, resourcesError.GetString("InvalidForex"))
                         Exit Sub
                     End If
