@@ -90,12 +90,12 @@ Public Class W_ProcessAssociateOBTB
                         If lint_Answer = DialogResult.OK Then
                             'lint_Answer is IGNORE (true)
                             'On 20090602, GroupCurrencyCode and EntityCurrencyCode always have the same type and name, always use group currency to check
-                            If Me.txtCurRate.Text <= 0 Then
+                            If Not IsNumeric(Me.txtCurRate.Text) OrElse Me.txtCurRate.Text <= 0 Then
                                 ErrorProvider.SetError(Me.txtCurRate, clsError.resourcesError.GetString("InvalidForex"))
                                 Exit Sub
                             End If
 
-                            If Me.txtPLCurRate.Text <= 0 Then
+                            If Not IsNumeric(Me.txtPLCurRate.Text) OrElse Me.txtPLCurRate.Text <= 0 Then
                                 ErrorProvider.SetError(Me.txtPLCurRate, clsError.resourcesError.GetString("InvalidForex"))
                                 Exit Sub
                             End If
