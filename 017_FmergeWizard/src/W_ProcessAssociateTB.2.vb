@@ -9,7 +9,7 @@ Partial Public Class W_ProcessAssociateTB
     Public WithEvents rbtnNewAcq As System.Windows.Forms.RadioButton
 
     ''' <summary>
-    ''' Any exception raised while setting up is caught and discarded, and the form still opens.
+    ''' Any exception raised while setting up is reported, and the form is then closed.
     ''' </summary>
     Private Sub W_ProcessOBTB_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
@@ -34,7 +34,8 @@ Partial Public Class W_ProcessAssociateTB
             Me.rbtnAddAcq.Checked = True
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex)
+            Me.Close()
         End Try
 
     End Sub
@@ -108,8 +109,8 @@ Partial Public Class W_ProcessAssociateTB
 
 
     ''' <summary>
-    ''' Both rates are looked up for the current entity and period. Picking the period after the
-    ''' entity leaves rates for the earlier period until the entity is validated again.
+    ''' Both rates are looked up for the current entity and period, and again in
+    ''' cboPeriod_Validating when the period is picked after the entity.
     ''' </summary>
     Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboEntity.Validating
         clsExtended.gf_RetrieveCurrency(cboEntity, txtCurRate, txtCurCode, txtCurDesc, cboPeriod, "Closing")
@@ -125,6 +126,12 @@ Partial Public Class W_ProcessAssociateTB
         ' Refills the investment-history lookup every time the entity is validated, so a previous
         ' selection can go stale.
         pclsWProcessAssociateTB.gf_RetrieveEntityHistoryInfo(cboEntity.Text("Fin_Entity_Main_Code"), cboEntityInvestInfo)
+    End Sub
+
+    Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
+        clsExtended.gf_RetrieveCurrency(cboEntity, txtCurRate, txtCurCode, txtCurDesc, cboPeriod, "Closing")
+        clsExtended.gf_RetrieveCurrency(cboEntity, txtPLCurRate, txtPLCurCode, txtPLCurDesc, cboPeriod, "Average")
+        If Me.Name = "W_ProcessAssociateOBTB" Then Me.txtPLCurRate.Text = Me.txtCurRate.Text
     End Sub
 
     ''' <summary>
@@ -218,14 +225,14 @@ Partial Public Class W_ProcessAssociateTB
 
                     If pclsWProcessAssociateTB.gf_CheckIsCOAExits(cboEntity.Text("Fin_Entity_Main_Code"), "") = False Then Exit Sub
                     If clsData.gf_ValidateYearLock(cboPeriod, False) = False Then Exit Sub
-                    ' The rate text must convert to a number, because CDbl raises an exception
-                    ' otherwise. Zero and negative rates are rejected. Only this
+                    ' Rate text that is not numeric is rejected before CDbl converts it. Zero and
+                    ' negative rates are rejected. Only this
                     ' additional-acquisition branch checks the rates.
-                    If Not CDbl(txtCurRate.Text) > 0 Then
+                    If Not IsNumeric(txtCurRate.Text) OrElse Not CDbl(txtCurRate.Text) > 0 Then
                         ErrorProvider.SetError(txtCurRate, clsError.resourcesError.GetString("InvalidForex"))
                         Exit Sub
                     End If
-                    If Not CDbl(txtPLCurRate.Text) > 0 Then
+                    If Not IsNumeric(txtPLCurRate.Text) OrElse Not CDbl(txtPLCurRate.Text) > 0 Then
                         ErrorProvider.SetError(txtPLCurRate, clsError.resourcesError.GetString("InvalidForex"))
                         Exit Sub
                     End If
@@ -254,16 +261,25 @@ Partial Public Class W_ProcessAssociateTB
                     Exit Sub
                 End If
 
+                WizardInvisible()
+                With grpProgress
+                    .Visible = True
+                    .Dock = DockStyle.Fill
+                    .BackColor = Color.Transparent
+                End With
+                Refresh()
+
                 If pclsWProcessAssociateTB.gf_DeleteSelectedPreAcq(dgvPreAcqList, cboEntity, cboEntity.Text("Fin_Entity_Main_Code"), ProgressBarCOA, Name) Then
-                    With grpProgress
+                    WizardInvisible()
+
+                    With grpFinished
                         .Visible = True
                         .Dock = DockStyle.Fill
                         .BackColor = Color.Transparent
                     End With
-
+                Else
                     WizardInvisible()
-
-                    With grpFinished
+                    With grpbPreAcqDateList
                         .Visible = True
                         .Dock = DockStyle.Fill
                         .BackColor = Color.Transparent
