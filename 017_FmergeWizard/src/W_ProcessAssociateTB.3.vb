@@ -39,6 +39,7 @@ Partial Public Class W_ProcessAssociateTB
                 gf_RollbackTrans()
 
                 gclsError.gf_ErrorHandler("TBImportClearTBDataFailed", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
+                lbVerificationBaseOnDateAndCode = False
                 ShowImportTBPage()
                 Return lbVerificationBaseOnDateAndCode
 
@@ -110,6 +111,7 @@ Partial Public Class W_ProcessAssociateTB
                 gf_RollbackTrans()
 
                 gclsError.gf_ErrorHandler("TBNoRE", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
+                lbVerificationBaseOnDateAndCode = False
                 ShowImportTBPage()
                 Return lbVerificationBaseOnDateAndCode
 
