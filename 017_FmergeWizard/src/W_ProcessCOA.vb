@@ -140,6 +140,12 @@ Partial Public Class W_ProcessCOA
                     ' again in FormClosed however far the wizard got.
                     If Not pclsWProcessCOA.gf_CreateFullTextIndex() Then
                         Me.Enabled = True
+                        WizardInvisible()
+                        With grpImportTB
+                            .Visible = True
+                            .Dock = DockStyle.Fill
+                            .BackColor = Color.Transparent
+                        End With
                         Exit Sub
                     End If
                     System.Threading.Thread.Sleep(3000)
