@@ -174,14 +174,24 @@ Partial Public Class W_ProcessOBTB
                 End If
 
 
+                WizardInvisible()
+                With grpProgress
+                    .Visible = True
+                    .Dock = DockStyle.Fill
+                    .BackColor = Color.Transparent
+                End With
+                Refresh()
+
                 If pclsWProcessOBTB.gf_DeleteSelectedPreAcq(dgvPreAcqList, cboEntity, cboEntity.Text("Fin_Entity_Main_Code"), chkImportPreAcq, ProgressBarCOA, Me.Name) = True Then
-                    With grpProgress
+                    WizardInvisible()
+                    With grpFinished
                         .Visible = True
                         .Dock = DockStyle.Fill
                         .BackColor = Color.Transparent
                     End With
+                Else
                     WizardInvisible()
-                    With grpFinished
+                    With grpbPreAcqDateList
                         .Visible = True
                         .Dock = DockStyle.Fill
                         .BackColor = Color.Transparent
@@ -197,7 +207,7 @@ Partial Public Class W_ProcessOBTB
                     gclsError.gf_ErrorHandler("VerifyImportOBTBError", , MessageBoxIcon.Information)
                     Exit Sub
                 ElseIf txtDifferences.Text > "" AndAlso txtDifferences.Text <> 0 Then
-                    gclsError.gf_ErrorHandler("UpdateRoundingDiff", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
+                    If gclsError.gf_ErrorHandler("UpdateRoundingDiff", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = Windows.Forms.DialogResult.No Then Exit Sub
                 End If
                 WizardInvisible()
                 With grpFinished
@@ -305,6 +315,7 @@ Partial Public Class W_ProcessOBTB
                 Else
                     clsConnection.gf_RollbackTrans()
                     ShowImportTBPage()
+                    Exit Function
                 End If
             Else
                 ' Cancel leaves the existing acquisition untouched.
