@@ -77,9 +77,11 @@ Public Class W_ProcessOtherInvestment
 #End Region
 
 #Region "Combo Box Events"
-    Private Sub cboGroup_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboGroup.Validating
+    Private Sub cboGroup_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboGroup.Validating, cboEntity.Validating
         ' Percentage and cost depend on the investing company, the entity and, for the percentage,
-        ' the period. Both boxes are disabled, so this is where they get their values.
+        ' the period. Both boxes are disabled, so this is where they get their values. The entity is
+        ' chosen first, so nothing is looked up until an investing company is chosen.
+        If cboGroup.Text("Fin_Entity_Main_Code") = "" Then Exit Sub
         Me.numPercentage.Text = pclsWProcessOtherInvestment.gf_ShareHolderPercentage(cboGroup.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code"), cboPeriod.Text("Fin_Period_Code"))
         Me.numCostInvestment.Text = pclsWProcessOtherInvestment.gf_InvestmentCost(cboGroup.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code"))
     End Sub
@@ -136,6 +138,7 @@ Public Class W_ProcessOtherInvestment
     Private Sub gf_GenerateJournal()
         Dim dgResult As DrateTix.FMerge_DataGridViewEntry
         Dim sAggregateCode As String
+        Dim blnInTrans As Boolean = False
 
         Try
             ' Cleared on every run. Both queries in gf_GetJournalData filter on this journal code.
@@ -143,6 +146,7 @@ Public Class W_ProcessOtherInvestment
 
             Me.ProgressBarCOA.Value += 1
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
 
             If pclsWProcessOtherInvestment.gf_GenerateJournal(cboEntity, cboGroup, dtpDate, numPercentage.Text, cboOtherInvestmentPL, cboOtherInvestmentBS, strJournalNo) Then
                 ''Generate Common DG with Acquisition Journal of Associate Company
@@ -164,6 +168,7 @@ Public Class W_ProcessOtherInvestment
                 ' The journal read comes before this rollback. After it, the review form gets the
                 ' generated lines only through dgResult and sAggregateCode.
                 clsConnection.gf_RollbackTrans()
+                blnInTrans = False
 
                 Me.ProgressBarCOA.Value += 1
                 ' With no journal lines, no form opens and the wizard stays open.
@@ -190,6 +195,7 @@ Public Class W_ProcessOtherInvestment
                 End If
             Else
                 clsConnection.gf_RollbackTrans()
+                blnInTrans = False
 
                 ' A failed generation sends the user back to the selection page.
                 WizardStep0.NextTo(Me.WizardStep2)
@@ -198,7 +204,10 @@ Public Class W_ProcessOtherInvestment
             Me.ProgressBarCOA.Value = 0
             Me.ProgressBarCOA.Visible = False
         Catch ex As Exception
-
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
+            Me.ProgressBarCOA.Value = 0
+            Me.ProgressBarCOA.Visible = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
@@ -253,7 +262,7 @@ Public Class W_ProcessOtherInvestment
                 End If
             End With
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 #End Region
