@@ -190,11 +190,13 @@ Public Class W_ProcessOtherInvestmentDisposal
             If pclsWProcessOtherInvestmentDisposal.gf_ClearDuplicateAssociateTB(cboEntity, DispDate) = False Then
                 clsConnection.gf_RollbackTrans()
                 WizardStep0.NextTo(WizardStep2)
+                Exit Sub
             End If
 
             If pclsWProcessOtherInvestmentDisposal.gf_ImportDisposalTB(txtLocation, cboEntity, ProgressBarCOA, DispDate, cboGroup, txtPLCurRate, txtCurRate) = False Then
                 clsConnection.gf_RollbackTrans()
                 WizardStep0.NextTo(WizardStep2)
+                Exit Sub
             Else
                 ' A successful import is committed on its own, and a fresh transaction is opened
                 ' so the journal generation below can be discarded without losing the imported
