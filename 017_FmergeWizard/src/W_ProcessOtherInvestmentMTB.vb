@@ -85,6 +85,7 @@ Public Class W_ProcessOtherInvestmentMTB
         Call clsConnection.gf_BeginTrans()
 
         If pclsWProcessOtherInvestmentTB.gf_ClearDuplicateTB(cboEntity, chkImportPreAcq, dtpDate, "AddOth", "Normal") = False Then
+            blnCommit = False
             Call clsConnection.gf_RollbackTrans()
             pclsError.gf_ErrorHandler("TBImportClearTBDataFailed", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
             ShowTBForexPage()
