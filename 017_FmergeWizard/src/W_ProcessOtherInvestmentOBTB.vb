@@ -84,6 +84,7 @@ Public Class W_ProcessOtherInvestmentOBTB
         ' balances the clear removed.
         Call clsConnection.gf_BeginTrans()
         If pclsWProcessOtherInvestmentTB.gf_ClearDuplicateTB(cboEntity, chkImportPreAcq, dtpDate, "OpenOth", "Normal") = False Then
+            blnCommit = False
             Call clsConnection.gf_RollbackTrans()
             pclsError.gf_ErrorHandler("TBImportClearTBDataFailed", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
             ShowTBForexPage()
