@@ -411,7 +411,7 @@ Partial Public Class W_ReMeasureGainLossOthInvPreSubsi
                 ErrorProvider.SetError(numShareholding, clsError.resourcesError.GetString("InvalidTotSharedIssued"))
                 WizardShareIssue.IsValidating = False
             Else
-                WizardInvestment.IsValidating = True
+                WizardShareIssue.IsValidating = True
                 WizardStep0.NextTo(WizardCOA)
                 WizardStep0.IsCancel = True
             End If
