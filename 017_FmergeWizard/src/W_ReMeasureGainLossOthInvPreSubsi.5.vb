@@ -137,7 +137,7 @@ Partial Public Class W_ReMeasureGainLossOthInvPreSubsi
 
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -171,7 +171,7 @@ Partial Public Class W_ReMeasureGainLossOthInvPreSubsi
 
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
