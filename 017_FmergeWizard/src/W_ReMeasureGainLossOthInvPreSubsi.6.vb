@@ -11,6 +11,7 @@ Partial Public Class W_ReMeasureGainLossOthInvPreSubsi
     ''' the figures are saved in one transaction, and only then are the entry screens opened.
     ''' </summary>
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             ' A user group without processing rights leaves here before anything is reversed or
             ' saved, and IsValidating is cleared.
@@ -45,6 +46,7 @@ Partial Public Class W_ReMeasureGainLossOthInvPreSubsi
 
             ' Only the four save calls below are inside this transaction.
             FMergeBusiness.clsConnection.gf_BeginTrans()
+            blnInTrans = True
 
             Dim pclsSaveGoodWillObj As FMergeBusiness.clsWPiecemealAcquisitionGoodwill = pclsWPiecemealAcquisitionGoodwill
             ' The literal zeros, "" and False fill parameters this step does not use.
@@ -70,6 +72,7 @@ Partial Public Class W_ReMeasureGainLossOthInvPreSubsi
             ' Committed before either entry screen opens, so the screens below run outside this
             ' transaction.
             FMergeBusiness.clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             ' These two values are passed only to the OCI entry screen.
             Dim numSaveType As New FMerge_NumberBox
@@ -133,7 +136,9 @@ Partial Public Class W_ReMeasureGainLossOthInvPreSubsi
             End If
 
         Catch ex As Exception
-
+            If blnInTrans Then FMergeBusiness.clsConnection.gf_RollbackTrans()
+            Me.WizardProgress.IsValidating = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
