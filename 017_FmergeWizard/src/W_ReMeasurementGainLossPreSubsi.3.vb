@@ -327,6 +327,7 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
                 numRemainPostAcqReserveCurYr.Text = FormatNumber(IsDBNumberNull(dPostAcqResAmt))
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
 
         End Try
     End Sub
