@@ -18,8 +18,8 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
     ''' remeasurement total, generates the journal and OCI lines, then sets up the review grids.
     ''' </summary>
     Private Sub WizardProgress_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardProgress.ShowFromNext
-        ' Any exception ends the remaining steps and is discarded, so whatever was filled before
-        ' the failure is left as it stands.
+        ' Any exception ends the remaining steps and is reported to the user, so whatever was
+        ' filled before the failure is left as it stands.
         Try
             'Initialize jouran entry datagrid
             With pclsWProcessOBTB
@@ -78,6 +78,7 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
             End With
 
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex)
         End Try
 
     End Sub
@@ -115,6 +116,7 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
             Me.numResultRemeasurementShareHeldPriorSubsi.Text = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(numTempResult))
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
