@@ -15,6 +15,7 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
     ''' grids.
     ''' </summary>
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             ' Without the group-restructuring permission nothing is reversed or saved, and
             ' IsValidating is cleared before leaving.
@@ -48,6 +49,7 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
                                                 txtOCIEntry.Text, REPORT_OUT_DIR_OCI, REPORT_ID, dgOCIResult, dgResult, blnOutput)
 
             FMergeBusiness.clsConnection.gf_BeginTrans()
+            blnInTrans = True
 
             With pclsWPiecemealAcquisitionGoodwill
                 ' The unused amount slots are passed as 0. Write-off and reserve come from the
@@ -94,6 +96,7 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
             ' The commit comes before the posting forms open. If those forms fail later, the saved
             ' goodwill records stay.
             FMergeBusiness.clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
 
             'in case when override the previous data , split group transaction into two part , one contain the OCI journal and result journal
@@ -178,7 +181,9 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
             End If
 
         Catch ex As Exception
-            'handle by top control
+            If blnInTrans Then FMergeBusiness.clsConnection.gf_RollbackTrans()
+            WizardProgress.IsValidating = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
