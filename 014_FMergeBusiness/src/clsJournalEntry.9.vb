@@ -357,6 +357,7 @@ Partial Public Class clsJournalEntry
 
         Catch ex As Exception
             gf_WizardJournalInitialize = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 

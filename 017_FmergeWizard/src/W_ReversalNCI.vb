@@ -11,6 +11,7 @@ Public Class W_ReversalNCI
     Dim pclsJournal As New FMergeBusiness.clsJournalEntry
     Dim pclsPeriod As New FMergeBusiness.clsPeriod
     Dim pclsWReversalJournalEntryRatio As New FMergeBusiness.clsWReversalJournalEntryRatio
+    Dim pstrJournalKey As String = ""
 
     Private Sub W_ReversalNCI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pclsDRAVEVIOForeignExchangeReserve.gf_IntializeForm(cboGroup, cboEntity, cboPeriod, lblPeriod, cboNCI)
@@ -146,10 +147,12 @@ Public Class W_ReversalNCI
 
     Private Sub WizardJournal_ShowFromNext(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WizardJournal.ShowFromNext
         Try
-            ' The grid loads only on the first visit, so ticks survive Back and Next. Use the
-            ' aggregate code filter to reload it.
-            If dgJournal.RowCount > 0 Then Return
+            ' The grid reloads only when the entity, group, period or NCI account has changed, so
+            ' ticks survive Back and Next. Use the aggregate code filter to reload it.
+            Dim strKey As String = cboEntity.Text & "|" & cboGroup.Text & "|" & cboPeriod.Text("Fin_Period_Code") & "|" & cboNCI.Text("Fin_COA_Code")
+            If dgJournal.RowCount > 0 AndAlso strKey = pstrJournalKey Then Return
             pclsJournal.gf_WizardJournalInitialize(dgJournal, cboPeriod, cboGroup, cboEntity, cboNCI, "")
+            pstrJournalKey = strKey
         Catch ex As Exception
 
         End Try
