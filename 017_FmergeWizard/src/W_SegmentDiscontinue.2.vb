@@ -187,12 +187,12 @@ Partial Public Class W_SegmentDiscontinue
             Else
                 ' In single-period mode, both the closing rate and the average rate must be above
                 ' zero.
-                If txtCurRate.Text <= 0 Then
+                If IsDBNumberNull(txtCurRate.Text) <= 0 Then
                     ErrorProvider.SetError(txtCurRate, pclsError.resourcesError.GetString("InvalidForex"))
                     WizardSelection.IsValidating = False
                     Exit Sub
                 End If
-                If txtPLCurRate.Text <= 0 Then
+                If IsDBNumberNull(txtPLCurRate.Text) <= 0 Then
                     ErrorProvider.SetError(txtPLCurRate, pclsError.resourcesError.GetString("InvalidForex"))
                     WizardSelection.IsValidating = False
                     Exit Sub
@@ -211,6 +211,7 @@ Partial Public Class W_SegmentDiscontinue
                 End If
             End If
             If Not pclsWSegmentDiscontinue.gf_IsCOAExits(cboEntity, cboPeriod) Then
+                WizardSelection.IsValidating = False
                 Exit Sub
             End If
             ' Import continues to WizardProgress0 and reversal continues to WizardStepDelete.
@@ -246,7 +247,9 @@ Partial Public Class W_SegmentDiscontinue
 
 
         Catch ex As Exception
-
+            pclsError.gf_ErrorHandler(ex)
+            WizardStep0.BackEnabled = True
+            WizardStep0.CancelEnabled = True
         End Try
     End Sub
 
@@ -304,7 +307,9 @@ Partial Public Class W_SegmentDiscontinue
                 gf_ReverseSegmentDiscontinue()
             End If
         Catch ex As Exception
-
+            pclsError.gf_ErrorHandler(ex)
+            WizardStep0.BackEnabled = True
+            WizardStep0.CancelEnabled = True
         End Try
 
     End Sub
