@@ -21,7 +21,7 @@ Partial Public Class W_SegmentDiscontinue
 
         ' The cells below are read from CurrentRow, so an empty grid or a missing current row ends
         ' the handler with nothing opened.
-        If dgvSegmentImport.RowCount = 0 OrElse dgvSegmentImport.CurrentRow Is Nothing Then
+        If dgvSegmentImport.RowCount = 0 OrElse dgvSegmentImport.CurrentRow Is Nothing OrElse e.ColumnIndex < 0 Then
             GoTo EndSub
         End If
 
@@ -34,7 +34,7 @@ Partial Public Class W_SegmentDiscontinue
         log_entity_main_code = cboEntity.Text("Fin_Entity_Main_Code")
 
         ' The message names the clicked column's header and the row's Description, and it is built
-        ' for every click even when no check fails.
+        ' for every click on a column cell even when no check fails.
         strMessage = "You are not allowed to edit " & _
                      dgvSegmentImport.Columns(e.ColumnIndex).HeaderText & _
                      " for " & dgvSegmentImport.CurrentRow.Cells("Description").Value & _
