@@ -315,8 +315,11 @@ Partial Public Class W_SetupEntity
 
                 ' On Backspace, the selected text is removed directly; with no selection, nothing
                 ' is removed here.
-                If e.KeyChar = ChrW(Keys.Back) Then
+                If e.KeyChar = ChrW(Keys.Back) AndAlso .SelectionLength > 0 Then
+                    Dim selStart As Integer = .SelectionStart
                     .Text = .Text.Remove(.SelectionStart, .SelectionLength)
+                    .SelectionStart = selStart
+                    e.Handled = True
                 End If
 
                 ' Apart from Backspace, only digit keys reach the ID box.
