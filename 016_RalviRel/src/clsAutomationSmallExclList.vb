@@ -719,7 +719,7 @@ Public Class clsAutomationSmallExclList
                                 End If
 
                                 'Validate First Character
-                                sFirstChar = Trim(.Rows(iRowIndex).Item("ExclListDesc").ToString).Substring(0, 1)
+                                sFirstChar = .Rows(iRowIndex).Item("ExclListDesc").ToString.Substring(0, 1)
                                 If sFirstChar = " " Then
                                     pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "B", CStr(iRowIndex + 1), sOriWsName, 2, _
                                                                                             "Small Balance Exclusion List Description")
@@ -1685,6 +1685,7 @@ Public Class clsAutomationSmallExclList
             With dtblSmallBalExclListMain
                 If .Rows.Count > 0 Then
                     For irow = 0 To .Rows.Count - 1
+                        sMasterDesc = ""
                         'Check for Update / Insert
 
                         sFinCode = IsDBStrNull(.Rows(irow).Item("Fin_SmallBalExclList_Code"))
