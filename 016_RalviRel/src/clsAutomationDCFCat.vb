@@ -2171,6 +2171,7 @@ Public Class clsAutomationDCFCat
                 If .Rows.Count > 0 Then
                     For iRowCount As Integer = 0 To .Rows.Count - 1
                         sFinCode = IsDBStrNull(.Rows(iRowCount).Item("Fin_DCF_TranxDesc_Code"))
+                        strMsg = ""
                         If sFinCode = "" Then
                             'If this is a new record then insert new item
                             sCommand = "Finproc_M_DCF_TranxDesc_Insert"
@@ -2296,6 +2297,7 @@ Public Class clsAutomationDCFCat
                 If .Rows.Count > 0 Then
                     For iRowCount As Integer = 0 To .Rows.Count - 1
                         sFinCode = IsDBStrNull(.Rows(iRowCount).Item("Fin_DCF_Category_Code"))
+                        strMsg = ""
                         If sFinCode = "" Then
                             'If this is a new record then insert new item
                             sCommand = "Finproc_M_DCF_Category_MainInsert"

@@ -1098,6 +1098,7 @@ Public Class clsAutomationDEETemptPack
                 If .Rows.Count > 0 Then
                     For idx1 = 0 To .Rows.Count - 1 Step 1
                         strFin_DataExtractExport_TemptPack_Code = FMergeBusiness.clsExtended.IsDBStrNull(.Rows(idx1)("Fin_DataExtractExport_TemptPack_Code"))
+                        strChangeCode = ""
                         ''' check whether the data already exist on the system or not, do action update.
                         If strFin_DataExtractExport_TemptPack_Code = "" Then
                             strSPName = "Finproc_M_DataExtractExport_TemptPack_Consol_MainInsert"
