@@ -1966,8 +1966,7 @@ Public Class clsImpExpAdvInterCoTELNODOR
             ' Columns are rebuilt before gf_InitializeExcel looks the tables up and fills them.
             gf_ClearDatatable()
 
-            ' Only strErr decides whether the export stops. A False return with an empty strErr
-            ' lets the export go on with whatever rows were loaded.
+            ' Only strErr decides whether the export stops; every False return sets it.
             gf_InitializeExcel(chkWithRecord, cboFromPeriod, blnIsAssociate, strErr)
             If strErr <> "" Then
                 gclsError.gf_ErrorHandler(strErr, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, True)
@@ -2031,7 +2030,7 @@ Public Class clsImpExpAdvInterCoTELNODOR
     ''' <summary>
     ''' Fills the two export tables from Movement_Export_InvTELNODOR_MonthlyTranx. The procedure must
     ''' return exactly two tables, transactions first and setup second; any other count sets
-    ''' sErrorMsg and returns False. An exception returns False without setting sErrorMsg.
+    ''' sErrorMsg and returns False. An exception returns False with its message in sErrorMsg.
     ''' </summary>
     Private Function gf_InitializeExcel(ByRef chkWithRecord As CheckBox, ByRef cboFromPeriod As FMerge_LookUp, ByRef blnIsAssociate As Boolean, ByRef sErrorMsg As String) As Boolean
         Try
@@ -2183,6 +2182,7 @@ Public Class clsImpExpAdvInterCoTELNODOR
 
 
         Catch ex As Exception
+            sErrorMsg = ex.Message
             gf_InitializeExcel = False
         End Try
 
