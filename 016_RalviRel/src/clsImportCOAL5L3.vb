@@ -334,7 +334,7 @@ Public Class clsImportCOAL5L3
                 If .Rows.Count > 0 Then
                     For intCount As Integer = 0 To .Rows.Count - 1
 
-                        If clsExtended.IsDBStrNull(.Rows(intCount).Cells(0).ToString.Replace("'", "''")) <> "" Then
+                        If clsExtended.IsDBStrNull(.Rows(intCount).Cells(0).Value) <> "" Then
                             ' Flagged rows carry an empty Tag in the L3 Code cell, so they are
                             ' never inserted, and their Missing or Incorrect status stays visible.
                             If clsExtended.IsDBStrNull(.Rows(intCount).Cells(2).Tag) <> "" Then
