@@ -87,4 +87,58 @@ Public Class ImportRulesTests
         Assert.StartsWith("RJE Setup Grouping Description contains ""space"" in front", CStr(dt.Rows(0)("ErrorMsg")))
     End Sub
 
+    <Fact>
+    Public Sub SmallBalanceExclusionListDescriptionWithLeadingSpaceIsRejected()
+        Dim dt As DataTable = NewErrorLog("OriWorksheet")
+        Dim ds As New DataSet
+        With ds.Tables.Add()
+            .Columns.Add("ExclListCode")
+            .Columns.Add("ExclListDesc")
+            .Rows.Add("L1", " List One")
+        End With
+        Dim mi As Reflection.MethodInfo = GetType(clsAutomationSmallExclList).GetMethod("pf_ImportSmallBalExclListFirstTwoColExcelValidation", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+
+        Dim blnValid As Boolean = CBool(mi.Invoke(New clsAutomationSmallExclList, New Object() {ds, 0, dt, "SmallBalExclList"}))
+
+        Assert.False(blnValid)
+        Assert.Equal("B", dt.Rows(0)("ColumnIndex"))
+    End Sub
+
+    <Fact>
+    Public Sub ConvertingRuleRowForLowerCaseTbSheetNeedsNoOffsetCode()
+        Dim dsExcel As New DataSet
+        With dsExcel.Tables.Add()
+            For Each sColumn As String In New String() {"worksheet_name", "original_acccode", "subsititue_debitbalcode", "subsititue_creditbalcode", "offset_acccode", "groupby_l4code"}
+                .Columns.Add(sColumn)
+            Next
+            .Rows.Add("tb", "A1", "A2", "A3", "", "No")
+        End With
+        Dim dsWorksheets As New DataSet
+        With dsWorksheets.Tables.Add()
+            .Columns.Add("WorksheetDescription")
+            .Rows.Add("TB")
+        End With
+        Dim dsAccounts As New DataSet
+        With dsAccounts.Tables.Add()
+            .Columns.Add("AccSource")
+            .Rows.Add("A1")
+            .Rows.Add("A2")
+            .Rows.Add("A3")
+        End With
+        Dim dtErrorLog As New DataTable
+        For Each sColumn As String In New String() {"Index", "ErrorLink", "ErrorMsg"}
+            dtErrorLog.Columns.Add(sColumn)
+        Next
+        Dim dtWorking As New DataTable
+        For Each sColumn As String In New String() {"Worksheet_Name", "Original_AccCode", "Subsititue_DebitBalCode", "Subsititue_CreditBalCode", "Offset_AccCode", "GroupBy_L4Code"}
+            dtWorking.Columns.Add(sColumn)
+        Next
+        Dim mi As Reflection.MethodInfo = GetType(clsConvertingRuleSetupBatch).GetMethod("gf_ImportFromExcelValidated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+
+        Dim blnValid As Boolean = CBool(mi.Invoke(New clsConvertingRuleSetupBatch, New Object() {dsExcel, dsWorksheets, dtErrorLog, dsAccounts, dtWorking}))
+
+        Assert.True(blnValid)
+        Assert.Equal(0, dtErrorLog.Rows.Count)
+    End Sub
+
 End Class
