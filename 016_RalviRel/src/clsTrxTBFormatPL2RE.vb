@@ -1305,10 +1305,11 @@ Public Class clsTrxTBFormatPL2RE
                 Exit Function
             End Try
 
+            Dim xlApp As Excel.Application = Nothing
+            Dim xlWorkBook As Excel.Workbook = Nothing
             Try
-                Dim xlApp As Excel.Application = New Excel.ApplicationClass
+                xlApp = New Excel.ApplicationClass
                 Dim xlWorkSheet As Excel.Worksheet = New Excel.WorksheetClass
-                Dim xlWorkBook As Excel.Workbook
                 Dim sFilePath As String = ""
                 Dim iLastRow As Integer = 0
                 iLastRow = sFileName.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
