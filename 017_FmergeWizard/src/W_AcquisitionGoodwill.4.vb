@@ -210,7 +210,7 @@ Partial Public Class W_AcquisitionGoodwill
             ' An empty trial balance grid blocks the move to the account page.
             If dgAcquisitionII.RowCount = 0 Then
                 ErrorProvider.SetError(dgAcquisitionII, clsError.resourcesError.GetString("W_AcquisitionGoodWillTB"))
-                WizardAcquisitionI.IsValidating = False
+                WizardAcquisitionII.IsValidating = False
                 Exit Sub
             End If
 
