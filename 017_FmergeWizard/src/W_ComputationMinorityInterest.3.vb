@@ -292,7 +292,7 @@ Partial Public Class W_ComputationMinorityInterest
                 WizardShareIssue.IsValidating = False
                 Exit Sub
             Else
-                WizardInvestment.IsValidating = True
+                WizardShareIssue.IsValidating = True
                 WizardStep0.NextTo(WizardInvestment)
                 WizardStep0.IsCancel = True
             End If
