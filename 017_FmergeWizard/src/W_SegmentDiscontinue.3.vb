@@ -194,7 +194,7 @@ Partial Public Class W_SegmentDiscontinue
             ProgressBarImport.Value = 0
             ProgressBarImport.Visible = False
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -235,7 +235,7 @@ Partial Public Class W_SegmentDiscontinue
                 ProgressBarCOA.Visible = False
             End With
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
@@ -287,7 +287,7 @@ Partial Public Class W_SegmentDiscontinue
             ProgressBarCOA.Value = 0
             ProgressBarCOA.Visible = False
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
