@@ -185,6 +185,7 @@ Partial Public Class W_AcquisitionGoodwill
             ' be changed to a value other than the one used to load the rows.
             numAcqRate.Enabled = False
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -300,6 +301,7 @@ Partial Public Class W_AcquisitionGoodwill
     ''' written after the commit, and the wizard closes.
     ''' </summary>
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             If clsData.gf_ValidateAllowProcessForm("GrpRestructuring", clsData.UserGroupId) = False Then
                 WizardProgress.IsValidating = False
@@ -312,6 +314,7 @@ Partial Public Class W_AcquisitionGoodwill
             chkBox.Checked = False
 
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
             pclsDRAVEVIOForeignExchangeReserve.gf_ReversePrevious_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkBox, Me.Name, False)
 
             With pclsWPiecemealAcquisitionGoodwill
@@ -325,6 +328,7 @@ Partial Public Class W_AcquisitionGoodwill
                 .gf_SaveGoodwill(CStr(GoodWillCode), clsExtended.IsDBNumberNull(numControllingStakePremium.Text))
             End With
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             Dim pdatPeriodOfFrom As String = ""
             Dim pdatPeriodOfTo As String = ""
@@ -335,7 +339,9 @@ Partial Public Class W_AcquisitionGoodwill
             End If
             Me.Close()
         Catch ex As Exception
-
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
+            WizardProgress.IsValidating = False
+            MsgBox(ex.Message)
         End Try
     End Sub
 #End Region
