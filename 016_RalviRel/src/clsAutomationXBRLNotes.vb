@@ -399,6 +399,7 @@ Partial Public Class clsAutomationXBRLNotes
                                                     , "") = False Then
                 gclsError.gf_ErrorHandler("Import failed.", , , True)
                 ProgressBar.Value = 0
+                clsConnection.gf_RollbackTrans()
                 lblnOutput = False
                 Exit Try
             End If
