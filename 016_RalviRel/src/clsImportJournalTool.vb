@@ -144,6 +144,7 @@ Partial Public Class clsImportJournalTool
             clsExtended.gf_retrieveLookUpPeriod(cboPeriod, "")
             lblPeriod.Text = pgTransactionYearType
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Function
 
