@@ -17,7 +17,7 @@ Partial Public Class clsImportJournalTool
 
     ''' <summary>
     ''' Re-runs the dividend calculation only when the journal touches exactly one level-one "51"
-    ''' account other than gRetainedEarning. With no such line, or two or more, nothing is
+    ''' account other than gRetainedEarning. With no such account, or two or more, nothing is
     ''' calculated and True is returned. A failed calculation sets the result to False, but the
     ''' previous group/entity is still attempted. ErrorMsg holds whatever the last failing call
     ''' wrote.
@@ -32,6 +32,7 @@ Partial Public Class clsImportJournalTool
         Dim flkEntity As DrateTix.FMerge_LookUp
         Dim ds As New DataSet
         Dim lCnt As Integer = 0
+        Dim sCountedCOA As String = ""
 
         Dim sSQL As String
         With dtblJournalDetail
@@ -51,7 +52,12 @@ Partial Public Class clsImportJournalTool
                             If ds.Tables(0).Rows.Count > 0 Then
                                 If ds.Tables(0).Rows(0).Item("COA_LevelOne_Code") = "51" Then
                                     If .Rows(intcell).Item("Fin_COA_Code") <> gRetainedEarning Then
-                                        lCnt = lCnt + 1
+                                        ' A line on the account counted just before is not counted
+                                        ' again, so a debit and a credit on one account count once.
+                                        If lCnt = 0 OrElse clsExtended.IsDBStrNull(.Rows(intcell).Item("Fin_COA_Code")) <> sCountedCOA Then
+                                            lCnt = lCnt + 1
+                                        End If
+                                        sCountedCOA = clsExtended.IsDBStrNull(.Rows(intcell).Item("Fin_COA_Code"))
                                     End If
                                 End If
                             End If
