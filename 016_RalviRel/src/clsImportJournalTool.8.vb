@@ -50,8 +50,8 @@ Partial Public Class clsImportJournalTool
                     ' that, for example, 10 sorts after 9 rather than after 1. Every code must
                     ' therefore be numeric.
                     strSQLQuery = "SELECT COA_Code, Description FROM M_COA_LevelFour WITH (NOLOCK) WHERE GroupCode = '" & clsData.GroupId & "' AND " & _
-                                  "      Fin_COA_Code <> (SELECT CurrentPL FROM M_GroupProfile WITH (NOLOCK) " & _
-                                  "                       WHERE GroupCode = '" & clsData.GroupId & "')	ORDER BY CAST(COA_Code AS NUMERIC(22,0))"
+                                  "      Fin_COA_Code NOT IN (SELECT CurrentPL FROM M_GroupProfile WITH (NOLOCK) " & _
+                                  "                       WHERE GroupCode = '" & clsData.GroupId & "' AND CurrentPL IS NOT NULL)	ORDER BY CAST(COA_Code AS NUMERIC(22,0))"
                 Case 3
                     ' The ADJ, UNA and UNC segments are taken out of the alphabetical list. They
                     ' are appended with fixed IDs 9999990 to 9999992, so they always sort last in
