@@ -248,7 +248,7 @@ Partial Public Class clsAutomationAdvIntercoElimination
                         sErrorMsg = "The maximum length for this field is " & sErrorMsgPassIn
 
                     Case clsError.enumExceptionType.MissingStartRangeCode ' --> no data inputed in start control
-                        sErrorMsg = "No data is entered on both " & sErrorMsgPassIn & ". Please enter in either & " & sControlDesc
+                        sErrorMsg = "No data is entered on both " & sErrorMsgPassIn & ". Please enter in either " & sControlDesc
 
                     Case clsError.enumExceptionType.MissingEndRangeCode ' --> data inputed in both controls
                         sErrorMsg = "Both " & sErrorMsgPassIn & " contain data, please enter data in either " & sControlDesc

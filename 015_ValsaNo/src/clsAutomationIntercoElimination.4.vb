@@ -443,7 +443,7 @@ Partial Class clsAutomationIntercoElimination
                 Case Is = 1
                     strErrorMsg = "The maximum length for this field is " & sErrorMsgPassIn
                 Case Is = 2
-                    strErrorMsg = "No data is entered on both " & sErrorMsgPassIn & ". Please enter in either & " & sControlDesc
+                    strErrorMsg = "No data is entered on both " & sErrorMsgPassIn & ". Please enter in either " & sControlDesc
                 Case Is = 3
                     strErrorMsg = "Both " & sErrorMsgPassIn & " contain data, please enter data in either " & sControlDesc
                 Case Is = 4
