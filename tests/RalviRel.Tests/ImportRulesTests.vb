@@ -141,4 +141,26 @@ Public Class ImportRulesTests
         Assert.Equal(0, dtErrorLog.Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub JournalReversalReminderAcceptsShortNoAnswers()
+        Dim dt As DataTable = NewErrorLog()
+        Dim ds As New DataSet
+        With ds.Tables.Add()
+            For Each sColumn As String In New String() {"JournalNo", "SubGroup", "Entity", "AggregateGroupCode", "AggregateEntityCode", "AggregateCode2", "ReversalReminder", _
+                                                        "COA_Code", "Description", "Debit", "Credit", "BizSeg", "CustLoc", "AssetsLoc", "Remarks"}
+                .Columns.Add(sColumn)
+            Next
+            .Rows.Add("JV1", "", "E1", "", "A1", "AC2", "n", "1000", "Cash", "150", "", "", "", "", "")
+            .Rows.Add("JV2", "", "E1", "", "A1", "AC2", "F", "2000", "Loan", "", "150", "", "", "", "")
+        End With
+        Dim dtTempCheck As New DataTable
+        dtTempCheck.Columns.Add("JournalNo")
+        Dim mi As Reflection.MethodInfo = GetType(clsImportJournalTool).GetMethod("pf_ImportJournalExcelValidation", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+
+        Dim blnValid As Boolean = CBool(mi.Invoke(New clsImportJournalTool, New Object() {ds, dt, "Import_Journal", dtTempCheck}))
+
+        Assert.True(blnValid)
+        Assert.Equal(0, dt.Rows.Count)
+    End Sub
+
 End Class
