@@ -137,7 +137,7 @@ Partial Public Class W_ProcessOBTB
 
     Private Sub cboEntity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboEntity.Validating
         ' The closing rate fills the main rate boxes and the average rate fills the PL boxes. Both
-        ' are looked up for the period selected in cboPeriod at the moment the entity is
+        ' are looked up for the period selected in cboPeriod, here and again when the period is
         ' validated.
         Call clsExtended.gf_RetrieveCurrency(cboEntity, txtCurRate, txtCurCode, txtCurDesc, cboPeriod, "Closing")
         Call clsExtended.gf_RetrieveCurrency(cboEntity, txtPLCurRate, txtPLCurCode, txtPLCurDesc, cboPeriod, "Average_Rate")
@@ -150,6 +150,11 @@ Partial Public Class W_ProcessOBTB
             cboPercentageShareholding.Text = ""
             Call pclsWProcessTB.gf_InitialiazeOCIPercentage(cboPercentageShareholding, cboEntity)
         End If
+    End Sub
+
+    Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
+        Call clsExtended.gf_RetrieveCurrency(cboEntity, txtCurRate, txtCurCode, txtCurDesc, cboPeriod, "Closing")
+        Call clsExtended.gf_RetrieveCurrency(cboEntity, txtPLCurRate, txtPLCurCode, txtPLCurDesc, cboPeriod, "Average_Rate")
     End Sub
 
     Private Sub cboEntityInvestInfo_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboEntityInvestInfo.Validating
