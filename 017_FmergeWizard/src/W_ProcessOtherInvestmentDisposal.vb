@@ -75,7 +75,9 @@ Public Class W_ProcessOtherInvestmentDisposal
         clsExtended.gf_RetrieveCurrency(cboEntity, txtPLCurRate, txtPLCurCode, txtPLCurDesc, cboPeriod, "Average")
     End Sub
 
-    Private Sub cboGroup_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboGroup.Validating
+    Private Sub cboGroup_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboGroup.Validating, cboEntity.Validating
+        ' The entity is chosen first, so nothing is looked up until an investing company is chosen.
+        If cboGroup.Text("Fin_Entity_Main_Code") = "" Then Exit Sub
         numPercentage.Text = pclsWProcessOtherInvestmentDisposal.gf_ShareHolderPercentage(cboGroup.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code"), cboPeriod.Text("Fin_Period_Code"))
         ' Cost of investment depends only on group and entity, not on the period.
         numCostInvestment.Text = pclsWProcessOtherInvestmentDisposal.gf_InvestmentCost(cboGroup.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code"))
