@@ -88,8 +88,9 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     End Sub
 
     Private Sub cboPeriod_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
-        ' The date follows the end date of the chosen period. Fin_Period_Code must convert to an
-        ' integer, or CInt throws.
+        ' The date follows the end date of the chosen period. With no period chosen,
+        ' Fin_Period_Code is empty and the date is left as it is.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(CInt(cboPeriod.Text("Fin_Period_Code")), "EndDate")
     End Sub
     Private Sub cboEntity_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboEntity.TextChanged

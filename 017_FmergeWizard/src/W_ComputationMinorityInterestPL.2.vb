@@ -115,7 +115,9 @@ Partial Public Class W_ComputationMinorityInterestPL
 
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
         ' Moves the journal date to the selected period's end date each time the period loses
-        ' focus. This overwrites any date typed in the meantime.
+        ' focus. This overwrites any date typed in the meantime. With no period chosen, the date
+        ' is left as it is.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(CInt(cboPeriod.Text("Fin_Period_Code")), "EndDate")
     End Sub
 

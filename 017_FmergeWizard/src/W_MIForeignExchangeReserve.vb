@@ -111,7 +111,9 @@ Public Class W_MIForeignExchangeReserve
     End Sub
 
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
-        ' Picking a period sets the transaction date to that period's end date.
+        ' Picking a period sets the transaction date to that period's end date. With no period
+        ' chosen, the date is left as it is.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(CInt(cboPeriod.Text("Fin_Period_Code")), "EndDate")
     End Sub
 
