@@ -412,8 +412,11 @@ Public Class M_COA_LevelFour
         Try
             With txtAccountCode
 
-                If e.KeyChar = ChrW(Keys.Back) Then
+                If e.KeyChar = ChrW(Keys.Back) AndAlso .SelectionLength > 0 Then
+                    Dim selStart As Integer = .SelectionStart
                     .Text = .Text.Remove(.SelectionStart, .SelectionLength)
+                    .SelectionStart = selStart
+                    e.Handled = True
                 End If
 
                 'only allow number to be input

@@ -419,8 +419,11 @@ Public Class M_COA_LevelThree
     Private Sub txtAccountCode_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtAccountCode.KeyPress
         With Me.txtAccountCode
             Try
-                If e.KeyChar = ControlChars.Back Then
+                If e.KeyChar = ControlChars.Back AndAlso .SelectionLength > 0 Then
+                    Dim selStart As Integer = .SelectionStart
                     .Text = .Text.Remove(.SelectionStart, .SelectionLength)
+                    .SelectionStart = selStart
+                    e.Handled = True
                 End If
 
 

@@ -289,8 +289,11 @@ Public Class M_COA_LevelTwo
     Private Sub txtAccountCode_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles txtAccountCode.KeyPress
         With Me.txtAccountCode
             Try
-                If e.KeyChar = ChrW(Keys.Back) Then
+                If e.KeyChar = ChrW(Keys.Back) AndAlso .SelectionLength > 0 Then
+                    Dim selStart As Integer = .SelectionStart
                     .Text = .Text.Remove(.SelectionStart, .SelectionLength)
+                    .SelectionStart = selStart
+                    e.Handled = True
                 End If
 
                 ' Only digits and Backspace reach the box; every other key is dropped by setting

@@ -393,10 +393,13 @@ Partial Public Class M_Entity
         With txtEntityID
 
             Try
-                ' Backspace is never marked handled. It removes the selected text here and is then
-                ' passed on to the box.
-                If e.KeyChar = Chr(8) Then
+                ' With a selection, Backspace removes the selected text here, leaves the caret where
+                ' the selection began and is marked handled. Without one it is passed on to the box.
+                If e.KeyChar = Chr(8) AndAlso .SelectionLength > 0 Then
+                    Dim selStart As Integer = .SelectionStart
                     .Text = .Text.Remove(.SelectionStart, .SelectionLength)
+                    .SelectionStart = selStart
+                    e.Handled = True
                 End If
 
                 If e.KeyChar <> Chr(8) Then
