@@ -263,6 +263,7 @@ Partial Public Class clsJournalEntry
 
         Catch ex As Exception
             gf_WizardJournalInitialize = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
@@ -309,6 +310,7 @@ Partial Public Class clsJournalEntry
 
         Catch ex As Exception
             gf_WizardJrIniMultiFilter = False
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
