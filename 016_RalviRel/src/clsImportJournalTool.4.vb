@@ -157,7 +157,8 @@ Partial Public Class clsImportJournalTool
                                 If IsDBStrNull(.Rows(iRow).Item(strDSCol7)) <> "" Then
                                     If IsDBStrNull(Trim(CStr(.Rows(iRow).Item(strDSCol7)))).ToLower = "true" Or _
                                             IsDBStrNull(Trim(CStr(.Rows(iRow).Item(strDSCol7)))).ToLower = "yes" Or _
-                                            IsDBStrNull(Trim(CStr(.Rows(iRow).Item(strDSCol7)))).ToLower = "y" Then
+                                            IsDBStrNull(Trim(CStr(.Rows(iRow).Item(strDSCol7)))).ToLower = "y" Or _
+                                            IsDBStrNull(Trim(CStr(.Rows(iRow).Item(strDSCol7)))).ToLower = "t" Then
                                         bReversalReminder = True
                                     Else
                                         bReversalReminder = False
