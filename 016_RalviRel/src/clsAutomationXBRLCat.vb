@@ -1083,7 +1083,8 @@ Public Class clsAutomationXBRLCat
             End With
 
         Catch ex As Exception
-            gf_ValidatedXBRLWorksheetDuplicated = False
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_ValidatedXBRLWorksheetDuplicated = True
         End Try
     End Function
 
@@ -1119,7 +1120,8 @@ Public Class clsAutomationXBRLCat
             End With
 
         Catch ex As Exception
-            gf_ValidatedXBRLWorksheetDescDuplicated = False
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_ValidatedXBRLWorksheetDescDuplicated = True
         End Try
     End Function
 
@@ -1296,7 +1298,8 @@ Public Class clsAutomationXBRLCat
             End With
 
         Catch ex As Exception
-            gf_ValidatedXBRLCatDuplicated = False
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_ValidatedXBRLCatDuplicated = True
         End Try
     End Function
 
@@ -1332,7 +1335,8 @@ Public Class clsAutomationXBRLCat
             End With
 
         Catch ex As Exception
-            gf_ValidatedXBRLCatDescDuplicated = False
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_ValidatedXBRLCatDescDuplicated = True
         End Try
     End Function
 
@@ -1396,7 +1400,8 @@ Public Class clsAutomationXBRLCat
             End With
 
         Catch ex As Exception
-            gf_ValidatedXBRLCatElementId = True
+            gclsError.gf_ErrorHandler(ex, False)
+            gf_ValidatedXBRLCatElementId = False
         End Try
     End Function
 
