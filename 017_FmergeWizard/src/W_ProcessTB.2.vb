@@ -328,6 +328,14 @@ Partial Public Class W_ProcessTB
     End Sub
 #End Region
 
+#Region "Validating cboPeriod"
+    Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
+        ' The rates depend on the period as well, so a period picked after the entity reads them again.
+        FMergeBusiness.clsExtended.gf_RetrieveCurrency(cboEntity, txtCurRate, txtCurCode, txtCurDesc, cboPeriod)
+        FMergeBusiness.clsExtended.gf_RetrieveCurrency(cboEntity, txtPLCurRate, txtPLCurCode, txtPLCurDesc, cboPeriod, "Average")
+    End Sub
+#End Region
+
 #Region "Databinding cboPercentageShareholding"
     Private Sub cboPercentageShareholding_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboPercentageShareholding.DataCompleteBinding
         With cboPercentageShareholding.frmLookUpDGV.dgvLookUp
