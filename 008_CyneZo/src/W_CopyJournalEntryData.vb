@@ -74,7 +74,8 @@ Public Class W_CopyJournalEntryData
 
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
         ' Every validation of the period resets the transaction date to that period's end date,
-        ' replacing any date picked earlier.
+        ' replacing any date picked earlier. With no period chosen, the date is left as it is.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
     End Sub
 
