@@ -153,8 +153,8 @@ Public Class Trx_MIAsscociatesSchedule
         fMdiForm.ErrorProvider.Clear()
         mblnDirty = clsData.Modified.Modify
         ' A new period moves the date to its end and rebuilds the detail, which drops any
-        ' generated journal.
-        dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
+        ' generated journal. With no period chosen, the date is left as it is.
+        If cboPeriod.Text("Fin_Period_Code") <> "" Then dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
         Call cboEntityGetFunction()
         blnRecal = True
     End Sub
