@@ -81,7 +81,9 @@ Public Class W_OCIAssociateForex
     End Sub
 
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
-        ' The journal date defaults to the chosen period's end date.
+        ' The journal date defaults to the chosen period's end date. With no period chosen, the
+        ' date and the percentage are left as they are.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
         ' Refresh the shareholding percentage whenever the period changes.
         cboGroup_Validating(cboGroup, e)
