@@ -51,8 +51,9 @@ Public Class Trx_Import_Journal_Tool
         Call cboPeriodLookUp_DataCompleteBinding(cboPeriod)
     End Sub
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
-        ' Leaving the period lookup always resets the transaction date to that period's EndDate,
-        ' overwriting any date picked earlier.
+        ' Leaving the period lookup resets the transaction date to that period's EndDate,
+        ' overwriting any date picked earlier. With no period chosen, the date is left as it is.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = CDate(pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate"))
     End Sub
     Private Sub cboFromYear_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboFromYear.DataCompleteBinding
