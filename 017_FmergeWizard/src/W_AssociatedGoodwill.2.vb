@@ -73,7 +73,8 @@ Partial Public Class W_AssociatedGoodwill
 
     Private Sub cboPeriod_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
         ' The date picker follows the period's end date. It is set when focus leaves the period
-        ' lookup, not while typing.
+        ' lookup, not while typing. With no period chosen, the date is left as it is.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
     End Sub
 

@@ -68,7 +68,9 @@ Partial Public Class W_DisposalGainLoss
     End Sub
 
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
-        ' Leaving the period box sets the journal date to the end date of that period.
+        ' Leaving the period box sets the journal date to the end date of that period. With no
+        ' period chosen, the date is left as it is.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
     End Sub
 

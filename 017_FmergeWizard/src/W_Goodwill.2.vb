@@ -65,6 +65,7 @@ Partial Public Class W_Goodwill
         'Purpose: To retrieve information of end date (key-in).
         'Description: Date Picker
         'Issues: Cross Reference - ON020, DP010, DP022
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
     End Sub
 

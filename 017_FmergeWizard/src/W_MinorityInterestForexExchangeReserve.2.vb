@@ -107,6 +107,7 @@ Partial Public Class W_MinorityInterestForexExchangeReserve
     ''' period's end date, replacing any date entered by hand.
     ''' </summary>
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         With pclsPeriod
             dtpDate.Value = .gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
         End With

@@ -68,7 +68,9 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
     End Sub
 
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
-        ' The period's end date becomes the transaction date.
+        ' The period's end date becomes the transaction date. With no period chosen, the date is
+        ' left as it is.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
     End Sub
 

@@ -80,7 +80,9 @@ Partial Public Class W_PiecemealDisposalGainLoss
     End Sub
 
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
-        ' The transaction date follows the end date of the chosen period.
+        ' The transaction date follows the end date of the chosen period. With no period chosen,
+        ' the date is left as it is.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(CInt(cboPeriod.Text("Fin_Period_Code")), "EndDate")
     End Sub
 

@@ -73,7 +73,9 @@ Partial Public Class W_PiecemealMinorityInterestDisposal
     End Sub
 
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
-        ' The journal date follows the chosen period and is set to that period's end date.
+        ' The journal date follows the chosen period and is set to that period's end date. With
+        ' no period chosen, the date is left as it is.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
     End Sub
 

@@ -97,6 +97,7 @@ Partial Public Class W_PiecemealOtherInvestmentDisposal
         '****************************************************************************
 
         'Get Process DTP from Period Code 
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(CInt(cboPeriod.Text("Fin_Period_Code")), "EndDate")
     End Sub
 #End Region

@@ -98,7 +98,9 @@ Partial Public Class W_ProcessAssociateDisposal
     End Sub
 
     Private Sub cboPeriod_Validating(ByVal sender As [Object], ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
-        ' The journal date defaults to the end date of the chosen period.
+        ' The journal date defaults to the end date of the chosen period. With no period chosen,
+        ' the date and the rates are left as they are.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(CInt(Me.cboPeriod.Text("Fin_Period_Code")), "EndDate")
         Call clsExtended.gf_RetrieveCurrency(cboEntity, txtCurRate, txtCurCode, txtCurDesc, cboPeriod, "Closing")
         Call clsExtended.gf_RetrieveCurrency(cboEntity, txtPLCurRate, txtPLCurCode, txtPLCurDesc, cboPeriod, "Average")

@@ -88,7 +88,9 @@ Public Class W_ProcessOtherInvestment
 
     Private Sub cboPeriod_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
         ' The journal date follows the end date of the chosen period. The percentage is then
-        ' recomputed because it depends on the period.
+        ' recomputed because it depends on the period. With no period chosen, both are left as
+        ' they are.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
 
         'Call validation

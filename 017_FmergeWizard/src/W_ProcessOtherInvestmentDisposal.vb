@@ -84,7 +84,9 @@ Public Class W_ProcessOtherInvestmentDisposal
     End Sub
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
         ' Changing the period moves the journal date to the period end date, and the shareholding
-        ' is looked up again because it depends on the period.
+        ' is looked up again because it depends on the period. With no period chosen, both are
+        ' left as they are.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
         cboGroup_Validating(cboGroup, e)
     End Sub

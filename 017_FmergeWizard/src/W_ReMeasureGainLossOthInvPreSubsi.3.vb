@@ -111,7 +111,8 @@ Partial Public Class W_ReMeasureGainLossOthInvPreSubsi
     Private Sub cboPeriod_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
         ' The lookup's Text is indexed by column name, here the period code. The date is reset to
         ' that period's EndDate each time the period lookup is validated, which overwrites any
-        ' date typed in by hand before.
+        ' date typed in by hand before. With no period chosen, the date is left as it is.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
     End Sub
 

@@ -118,6 +118,7 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
 
         'Update Date Picker depend upon Period change
+        If Me.cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         Me.dtpDate.Value = Me.pclsPeriod.gf_RetrieveRecord(Me.cboPeriod.Text("Fin_Period_Code"), _
                                                            "EndDate")
     End Sub

@@ -63,7 +63,8 @@ Public Class W_ReversalNCI
 
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
         ' Leaving the period field resets the transaction date to that period's end date,
-        ' replacing any date typed earlier.
+        ' replacing any date typed earlier. With no period chosen, the date is left as it is.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
 
     End Sub
