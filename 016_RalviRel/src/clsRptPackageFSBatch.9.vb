@@ -19,7 +19,8 @@ Partial Public Class clsRptPackageFSBatch
     ''' <summary>
     ''' Runs one report tab end to end and moves its grid row through 10, 60, 80 and 90 percent.
     ''' sWsDesc names both the exported .xls file and the sheet copied into the master workbook.
-    ''' Returns False with sErrorMsg set if the master file check fails or any step throws.
+    ''' Returns False with sErrorMsg set if the report export or the master file check fails, or
+    ''' any step throws.
     ''' </summary>
     Private Function gf_InitializeExcel(ByRef RptForm As Rpt_Package_FS_Batch, ByRef sTabCode As String, ByRef sRptDesc As String, _
 ByRef sWsDesc As String, ByRef intRow As Integer, _
@@ -89,6 +90,8 @@ ByRef sErrorMsg As String) As Boolean
                     gf_InitializeAssoRpt(RptForm.cboFromPeriod16, RptForm.cboEntity16, RptForm.chkRemoveZero16, RptForm.chkShowDetail16, RptForm.txtImportLocation, sWsDesc, sErrorMsg)
 
             End Select
+            ' A report that failed to export has set sErrorMsg; stop before the .xls is opened.
+            If sErrorMsg <> "" Then Return False
 
             RptForm.dgvDetails.Rows(intRow).Cells("Status").Value = "Format the exported " & sRptDesc & " report Excel file"
             RptForm.dgvDetails.Rows(intRow).Cells("Progress").Value = 60
