@@ -299,7 +299,7 @@ End Function
             Exit Function
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function

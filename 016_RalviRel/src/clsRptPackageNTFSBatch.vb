@@ -155,7 +155,7 @@ Public Class clsRptPackageNTFSBatch
             dgvSummary.RowHeadersVisible = False
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
