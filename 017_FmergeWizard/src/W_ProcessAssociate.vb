@@ -73,6 +73,8 @@ Public Class W_ProcessAssociate
 
 #Region "Combo Box Events"
     Private Sub cboGroup_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboGroup.Validating
+        ' Nothing is looked up until the entity, an investing company and a period are chosen.
+        If cboEntity.Text("Fin_Entity_Main_Code") = "" OrElse cboGroup.Text("Fin_Entity_Main_Code") = "" OrElse cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         Me.numPercentage.Text = pclsWProcessAssociate.gf_ShareHolderPercentage(cboGroup.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code"), cboPeriod.Text("Fin_Period_Code"))
         Me.numCostInvestment.Text = pclsWProcessAssociate.gf_InvestmentCost(cboGroup.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code"))
     End Sub

@@ -79,9 +79,9 @@ Public Class W_ProcessOtherInvestment
 #Region "Combo Box Events"
     Private Sub cboGroup_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboGroup.Validating, cboEntity.Validating
         ' Percentage and cost depend on the investing company, the entity and, for the percentage,
-        ' the period. Both boxes are disabled, so this is where they get their values. The entity is
-        ' chosen first, so nothing is looked up until an investing company is chosen.
-        If cboGroup.Text("Fin_Entity_Main_Code") = "" Then Exit Sub
+        ' the period. Both boxes are disabled, so this is where they get their values. Nothing is
+        ' looked up until the entity, an investing company and a period are chosen.
+        If cboEntity.Text("Fin_Entity_Main_Code") = "" OrElse cboGroup.Text("Fin_Entity_Main_Code") = "" OrElse cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         Me.numPercentage.Text = pclsWProcessOtherInvestment.gf_ShareHolderPercentage(cboGroup.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code"), cboPeriod.Text("Fin_Period_Code"))
         Me.numCostInvestment.Text = pclsWProcessOtherInvestment.gf_InvestmentCost(cboGroup.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code"))
     End Sub

@@ -76,8 +76,8 @@ Public Class W_ProcessOtherInvestmentDisposal
     End Sub
 
     Private Sub cboGroup_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboGroup.Validating, cboEntity.Validating
-        ' The entity is chosen first, so nothing is looked up until an investing company is chosen.
-        If cboGroup.Text("Fin_Entity_Main_Code") = "" Then Exit Sub
+        ' Nothing is looked up until the entity, an investing company and a period are chosen.
+        If cboEntity.Text("Fin_Entity_Main_Code") = "" OrElse cboGroup.Text("Fin_Entity_Main_Code") = "" OrElse cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         numPercentage.Text = pclsWProcessOtherInvestmentDisposal.gf_ShareHolderPercentage(cboGroup.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code"), cboPeriod.Text("Fin_Period_Code"))
         ' Cost of investment depends only on group and entity, not on the period.
         numCostInvestment.Text = pclsWProcessOtherInvestmentDisposal.gf_InvestmentCost(cboGroup.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code"))
