@@ -5,14 +5,12 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
     ''' <summary>
     ''' Fills the export tables of ldsExport from the template selected in cboTemplate and from the
     ''' cells of dgFormula, ready to be written into an Excel workbook. Returns True when every step
-    ''' completes and False when any step throws. Tables filled before the failing step keep the
-    ''' rows they already received. As a side effect, the RangeType cell in row 0 of the grid is
-    ''' overwritten.
+    ''' completes; an error in any step is passed on to the caller. As a side effect, the RangeType
+    ''' cell in row 0 of the grid is overwritten.
     ''' </summary>
     Private Function gf_InitializeExcel(ByRef dgFormula As DrateTix.FMerge_DataGridViewEntry, ByRef cboTemplate As DrateTix.FMerge_LookUp) As Boolean
         Try
-            ' The result is set first so that only the Catch block can turn it to False; reaching
-            ' the end of the Try means success.
+            ' The result is set first; reaching the end of the Try means success.
             gf_InitializeExcel = True
 
             Dim lintCount As Integer
@@ -1025,9 +1023,9 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
             ldsFormula = Nothing
 
         Catch ex As Exception
-            ' Any exception, whether from a failed lookup, a missing column or a bad cast, ends
-            ' the function here with False. The exception object itself is not used.
-            gf_InitializeExcel = False
+            ' Any exception, whether from a failed lookup, a missing column or a bad cast, goes to
+            ' gf_ExportTemplate, which reports it and stops the export.
+            Throw
         End Try
     End Function
 

@@ -7,8 +7,8 @@ Partial Public Class clsAutomationAdvInterCoStock
 	Inherits FMergeBusiness.clsData
 
 	''' <summary>
-	''' Fills the five export tables held in lDSExport with the current group's data. Returns False
-	''' if any step throws.
+	''' Fills the five export tables held in lDSExport with the current group's data. An error in
+	''' any step is passed on to the caller.
 	''' </summary>
 	Private Function gf_InitializeExcel(ByRef blnWithRecord As Boolean) As Boolean
 		Dim dtTempMain As DataTable
@@ -26,7 +26,7 @@ Partial Public Class clsAutomationAdvInterCoStock
 		Dim drNewRowEntityList As DataRow
 
 		Try
-			' The result stays True unless an exception is caught below.
+			' The result is True once every step has run; an error is passed on.
 			gf_InitializeExcel = True
 
 			lDS = New DataSet
@@ -284,9 +284,8 @@ Partial Public Class clsAutomationAdvInterCoStock
             End With
 
 		Catch ex As Exception
-			' Any failure returns False without calling the error handler. Rows added before the
-			' failure stay in the tables.
-			gf_InitializeExcel = False
+			' Any failure goes to gf_ExportTemplate, which reports it and stops the export.
+			Throw
 		End Try
 	End Function
 
