@@ -19,11 +19,14 @@ Partial Public Class clsRptPackageFSBatch
     ''' <summary>
     ''' Runs one report tab end to end and moves its grid row through 10, 60, 80 and 90 percent.
     ''' sWsDesc names both the exported .xls file and the sheet copied into the master workbook.
-    ''' Returns False with sErrorMsg set if the master file check fails or any step throws.
+    ''' Returns False with sErrorMsg set if the report export or the master file check fails, or
+    ''' any step throws.
     ''' </summary>
     Private Function gf_InitializeExcel(ByRef RptForm As Rpt_Package_FS_Batch, ByRef sTabCode As String, ByRef sRptDesc As String, _
 ByRef sWsDesc As String, ByRef intRow As Integer, _
 ByRef sErrorMsg As String) As Boolean
+
+        Dim appEXL As Microsoft.Office.Interop.Excel.Application = Nothing
 
         Try
 
@@ -87,12 +90,14 @@ ByRef sErrorMsg As String) As Boolean
                     gf_InitializeAssoRpt(RptForm.cboFromPeriod16, RptForm.cboEntity16, RptForm.chkRemoveZero16, RptForm.chkShowDetail16, RptForm.txtImportLocation, sWsDesc, sErrorMsg)
 
             End Select
+            ' A report that failed to export has set sErrorMsg; stop before the .xls is opened.
+            If sErrorMsg <> "" Then Return False
 
             RptForm.dgvDetails.Rows(intRow).Cells("Status").Value = "Format the exported " & sRptDesc & " report Excel file"
             RptForm.dgvDetails.Rows(intRow).Cells("Progress").Value = 60
 
             Dim IndexMaster As Integer
-            Dim appEXL As New Microsoft.Office.Interop.Excel.Application
+            appEXL = New Microsoft.Office.Interop.Excel.Application
             Dim _xlWorkbook As Microsoft.Office.Interop.Excel.Workbook = appEXL.Workbooks.Open(RptForm.txtImportLocation.Text & "\" & sWsDesc & ".xls")
             appEXL.Visible = False
             ' With IncludeFont off, applying any of this workbook's styles leaves cell fonts
@@ -223,6 +228,7 @@ Line1:
             _xlWorkbook.SaveAs(RptForm.txtImportLocation.Text & "\" & sWsDesc & ".xls")
             ' Quit Excel and release the COM object
             gf_KillExcelProcess(appEXL, _xlWorkbook)
+            appEXL = Nothing
 
             RptForm.dgvDetails.Rows(intRow).Cells("Status").Value = "Copy the worksheet contained in the exported " & sRptDesc & " report Excel file to the master Excel workbook."
             RptForm.dgvDetails.Rows(intRow).Cells("Progress").Value = 80
@@ -314,7 +320,7 @@ Line1:
             End If
 
             If SheetExists Then
-                If intWsID = 1 Then
+                If intWsID = 1 AndAlso sWsID_ <> "" Then
                     Dim xlDelSheet As Microsoft.Office.Interop.Excel.Worksheet = _xlWorkbook_.Sheets.Item(sWsID_)
 
                     'Start - Delete Worksheet
@@ -333,6 +339,7 @@ Line1:
 
             ' Quit Excel and release the COM object
             gf_Kill2ExcelProcess(appEXL, _xlWorkbook, _xlWorkbook_)
+            appEXL = Nothing
 
             ' With chkDoNotRemove checked, the exported .xls is left beside the master.
             If RptForm.chkDoNotRemove.Checked = False Then
@@ -352,6 +359,11 @@ Line1:
             ' sErrorMsg.
             sErrorMsg = ex.Message
             gf_InitializeExcel = False
+            ' Quits any Excel instance still open so its workbooks are not left locked.
+            If appEXL IsNot Nothing Then
+                appEXL.DisplayAlerts = False
+                gf_KillExcelProcess(appEXL, Nothing)
+            End If
         End Try
 
     End Function

@@ -75,14 +75,18 @@ Public Class W_ProcessOtherInvestmentDisposal
         clsExtended.gf_RetrieveCurrency(cboEntity, txtPLCurRate, txtPLCurCode, txtPLCurDesc, cboPeriod, "Average")
     End Sub
 
-    Private Sub cboGroup_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboGroup.Validating
+    Private Sub cboGroup_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboGroup.Validating, cboEntity.Validating
+        ' Nothing is looked up until the entity, an investing company and a period are chosen.
+        If cboEntity.Text("Fin_Entity_Main_Code") = "" OrElse cboGroup.Text("Fin_Entity_Main_Code") = "" OrElse cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         numPercentage.Text = pclsWProcessOtherInvestmentDisposal.gf_ShareHolderPercentage(cboGroup.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code"), cboPeriod.Text("Fin_Period_Code"))
         ' Cost of investment depends only on group and entity, not on the period.
         numCostInvestment.Text = pclsWProcessOtherInvestmentDisposal.gf_InvestmentCost(cboGroup.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code"))
     End Sub
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
         ' Changing the period moves the journal date to the period end date, and the shareholding
-        ' is looked up again because it depends on the period.
+        ' is looked up again because it depends on the period. With no period chosen, both are
+        ' left as they are.
+        If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
         cboGroup_Validating(cboGroup, e)
     End Sub
@@ -190,11 +194,13 @@ Public Class W_ProcessOtherInvestmentDisposal
             If pclsWProcessOtherInvestmentDisposal.gf_ClearDuplicateAssociateTB(cboEntity, DispDate) = False Then
                 clsConnection.gf_RollbackTrans()
                 WizardStep0.NextTo(WizardStep2)
+                Exit Sub
             End If
 
             If pclsWProcessOtherInvestmentDisposal.gf_ImportDisposalTB(txtLocation, cboEntity, ProgressBarCOA, DispDate, cboGroup, txtPLCurRate, txtCurRate) = False Then
                 clsConnection.gf_RollbackTrans()
                 WizardStep0.NextTo(WizardStep2)
+                Exit Sub
             Else
                 ' A successful import is committed on its own, and a fresh transaction is opened
                 ' so the journal generation below can be discarded without losing the imported
