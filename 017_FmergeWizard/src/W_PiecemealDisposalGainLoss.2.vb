@@ -14,7 +14,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
 
 #Region " Screen "
 
-    Private Sub W_DisposalGainLoss_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub W_DisposalGainLoss_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim lobjResult As Boolean
 
         ' The lookups and the journal date are set up before the access check. If the check fails,

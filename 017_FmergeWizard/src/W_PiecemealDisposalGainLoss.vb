@@ -88,19 +88,19 @@ Partial Public Class W_PiecemealDisposalGainLoss
 #Region " Declarations "
 
     ''' <summary>
-    ''' Class-level Dim fields are Private and start as Nothing. Calling a member on one of these
-    ''' business objects before it is assigned throws NullReferenceException.
+    ''' Class-level Dim fields are Private. The business objects are made with the form, before its
+    ''' controls are built.
     ''' </summary>
-    Dim pclsWPiecemealAcquisitionGoodwill As FMergeBusiness.clsWPiecemealAcquisitionGoodwill
-    Dim pclsWPiecemealDisposalGainLoss As FMergeBusiness.clsWPiecemealDisposalGainLoss
-    Dim pclsTrxEntity As FMergeBusiness.clsTrxEntity
-    Dim pclsWProcessDisposalTB As FMergeBusiness.clsWProcessDisposalTB
-    Dim pclsWProcessOBTB As FMergeBusiness.clsWProcessOBTB
-    Dim pclsJournal As FMergeBusiness.clsJournalEntry
-    Dim pclsPeriod As FMergeBusiness.clsPeriod
-    Dim pclsTrxEntityTotalShareIssued As FMergeBusiness.clsTrxEntityTotalShareIssued
-    Dim pclsWDisposalGainLoss As FMergeBusiness.clsWDisposalGainLoss
-    Dim pclsDRAVEVIOForeignExchangeReserve As FMergeBusiness.clsDRAVEVIOForeignExchangeReserve
+    Dim pclsWPiecemealAcquisitionGoodwill As New FMergeBusiness.clsWPiecemealAcquisitionGoodwill
+    Dim pclsWPiecemealDisposalGainLoss As New FMergeBusiness.clsWPiecemealDisposalGainLoss
+    Dim pclsTrxEntity As New FMergeBusiness.clsTrxEntity
+    Dim pclsWProcessDisposalTB As New FMergeBusiness.clsWProcessDisposalTB
+    Dim pclsWProcessOBTB As New FMergeBusiness.clsWProcessOBTB
+    Dim pclsJournal As New FMergeBusiness.clsJournalEntry
+    Dim pclsPeriod As New FMergeBusiness.clsPeriod
+    Dim pclsTrxEntityTotalShareIssued As New FMergeBusiness.clsTrxEntityTotalShareIssued
+    Dim pclsWDisposalGainLoss As New FMergeBusiness.clsWDisposalGainLoss
+    Dim pclsDRAVEVIOForeignExchangeReserve As New FMergeBusiness.clsDRAVEVIOForeignExchangeReserve
     ''' <summary>
     ''' Integer field, 0 until assigned.
     ''' </summary>
