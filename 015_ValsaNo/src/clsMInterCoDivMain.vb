@@ -17,7 +17,7 @@ Partial Public Class clsMInterCoDivMain
     ''' Period granularity for dividend payment, set from the group profile.
     ''' </summary>
     Public pgDivPayCashFlowTransactionYearType As String
-    Dim pclsCommonUseCode As clsCommonUseCode
+    Dim pclsCommonUseCode As New clsCommonUseCode
 
     ''' <summary>
     ''' These base overrides do no work. Form setup is done by the overloads below.
