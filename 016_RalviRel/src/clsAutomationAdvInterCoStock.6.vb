@@ -224,105 +224,117 @@ Partial Public Class clsAutomationAdvInterCoStock
     End Function
 
     Private Function gf_ValidatedInvStockCode(ByRef sCode As String, ByRef sDesc As String, ByRef sFin_Adv_StockCode As String) As Boolean
+        Try
 
-        gf_ValidatedInvStockCode = False
-        Dim sSql As String = ""
-        Dim Ds As New DataSet
-        Dim sStrSQLCode As String = sCode
-        sStrSQLCode = sStrSQLCode.Replace("'", "''")
-        Dim sStrSQLDesc As String = sDesc
-        sStrSQLDesc = sStrSQLDesc.Replace("'", "''")
+            gf_ValidatedInvStockCode = False
+            Dim sSql As String = ""
+            Dim Ds As New DataSet
+            Dim sStrSQLCode As String = sCode
+            sStrSQLCode = sStrSQLCode.Replace("'", "''")
+            Dim sStrSQLDesc As String = sDesc
+            sStrSQLDesc = sStrSQLDesc.Replace("'", "''")
 
-        sSql = "SELECT Fin_Adv_StockCode FROM M_AdvInterCo_Stock_Main WITH (NOLOCK)" & _
-               " WHERE GroupCode = '" & GroupId & "' AND Code = '" & sStrSQLCode & "' AND Description = '" & sStrSQLDesc & "'"
+            sSql = "SELECT Fin_Adv_StockCode FROM M_AdvInterCo_Stock_Main WITH (NOLOCK)" & _
+                   " WHERE GroupCode = '" & GroupId & "' AND Code = '" & sStrSQLCode & "' AND Description = '" & sStrSQLDesc & "'"
 
-        Ds = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
-        With Ds
+            Ds = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
+            With Ds
 
-            If .Tables.Count > 0 Then
+                If .Tables.Count > 0 Then
 
-                With .Tables(0)
+                    With .Tables(0)
 
 
-                    If .Rows.Count > 0 Then
-                        sFin_Adv_StockCode = .Rows(0).Item("Fin_Adv_StockCode")
-                        gf_ValidatedInvStockCode = True
-                    End If
+                        If .Rows.Count > 0 Then
+                            sFin_Adv_StockCode = .Rows(0).Item("Fin_Adv_StockCode")
+                            gf_ValidatedInvStockCode = True
+                        End If
 
-                End With
+                    End With
 
-            End If
+                End If
 
-        End With
+            End With
 
+        Catch ex As Exception
+            Throw
+        End Try
     End Function
 
     Private Function gf_ValidatedInvStockCodeDuplicated(ByRef sCode As String, ByRef sDesc As String) As Boolean
+        Try
 
-        gf_ValidatedInvStockCodeDuplicated = False
-        Dim sSql As String = ""
-        Dim Ds As New DataSet
-        Dim sStrSQLCode As String = sCode
-        sStrSQLCode = sStrSQLCode.Replace("'", "''")
-        Dim sStrSQLDesc As String = sDesc
-        sStrSQLDesc = sStrSQLDesc.Replace("'", "''")
+            gf_ValidatedInvStockCodeDuplicated = False
+            Dim sSql As String = ""
+            Dim Ds As New DataSet
+            Dim sStrSQLCode As String = sCode
+            sStrSQLCode = sStrSQLCode.Replace("'", "''")
+            Dim sStrSQLDesc As String = sDesc
+            sStrSQLDesc = sStrSQLDesc.Replace("'", "''")
 
-        sSql = "SELECT * FROM M_AdvInterCo_Stock_Main WITH (NOLOCK)" & _
-               " WHERE GroupCode = '" & GroupId & "' AND Code = '" & sStrSQLCode & "' AND " & _
-               "      Description <> '" & sStrSQLDesc & "'"
+            sSql = "SELECT * FROM M_AdvInterCo_Stock_Main WITH (NOLOCK)" & _
+                   " WHERE GroupCode = '" & GroupId & "' AND Code = '" & sStrSQLCode & "' AND " & _
+                   "      Description <> '" & sStrSQLDesc & "'"
 
-        Ds = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
-        With Ds
+            Ds = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
+            With Ds
 
-            If .Tables.Count > 0 Then
+                If .Tables.Count > 0 Then
 
-                With .Tables(0)
+                    With .Tables(0)
 
 
-                    If .Rows.Count > 0 Then
-                        gf_ValidatedInvStockCodeDuplicated = True
-                    End If
+                        If .Rows.Count > 0 Then
+                            gf_ValidatedInvStockCodeDuplicated = True
+                        End If
 
-                End With
+                    End With
 
-            End If
+                End If
 
-        End With
+            End With
 
+        Catch ex As Exception
+            Throw
+        End Try
     End Function
 
     Private Function gf_ValidatedInvStockCodeDescDuplicated(ByRef sCode As String, ByRef sDesc As String) As Boolean
+        Try
 
-        gf_ValidatedInvStockCodeDescDuplicated = False
-        Dim sSql As String = ""
-        Dim Ds As New DataSet
-        Dim sStrSQLCode As String = sCode
-        sStrSQLCode = sStrSQLCode.Replace("'", "''")
-        Dim sStrSQLDesc As String = sDesc
-        sStrSQLDesc = sStrSQLDesc.Replace("'", "''")
+            gf_ValidatedInvStockCodeDescDuplicated = False
+            Dim sSql As String = ""
+            Dim Ds As New DataSet
+            Dim sStrSQLCode As String = sCode
+            sStrSQLCode = sStrSQLCode.Replace("'", "''")
+            Dim sStrSQLDesc As String = sDesc
+            sStrSQLDesc = sStrSQLDesc.Replace("'", "''")
 
-        sSql = "SELECT * FROM M_AdvInterCo_Stock_Main WITH (NOLOCK)" & _
-               " WHERE GroupCode = '" & GroupId & "' AND Code <> '" & sStrSQLCode & "' AND " & _
-               "      Description = '" & sStrSQLDesc & "'"
+            sSql = "SELECT * FROM M_AdvInterCo_Stock_Main WITH (NOLOCK)" & _
+                   " WHERE GroupCode = '" & GroupId & "' AND Code <> '" & sStrSQLCode & "' AND " & _
+                   "      Description = '" & sStrSQLDesc & "'"
 
-        Ds = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
-        With Ds
+            Ds = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
+            With Ds
 
-            If .Tables.Count > 0 Then
+                If .Tables.Count > 0 Then
 
-                With .Tables(0)
+                    With .Tables(0)
 
 
-                    If .Rows.Count > 0 Then
-                        gf_ValidatedInvStockCodeDescDuplicated = True
-                    End If
+                        If .Rows.Count > 0 Then
+                            gf_ValidatedInvStockCodeDescDuplicated = True
+                        End If
 
-                End With
+                    End With
 
-            End If
+                End If
 
-        End With
+            End With
 
+        Catch ex As Exception
+            Throw
+        End Try
     End Function
 
     Private Function gf_ValidatedCOA(ByRef sCode As String, ByRef sDesc As String, ByRef iType As Integer, ByRef sFinCode As String) As Boolean
