@@ -616,9 +616,8 @@ Public Class clsTrxCompareCOABatch
             ' The log is emptied so that the second pass reports only its own errors.
             lErrorLog.Rows.Clear()
 
-            ' A fresh DataSet is passed in. If the COA query fails, the error is raised to the
-            ' handler below and the row's Status shows it.
-            dsCOA = New DataSet
+            ' If the COA query fails, the error is raised to the handler below and the row's
+            ' Status shows it.
             'Validate Excel Table value 
             Call gf_RetrieveCOA(dsCOA)
 
