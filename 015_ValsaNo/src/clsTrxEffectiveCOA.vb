@@ -486,7 +486,7 @@ Public Class clsTrxEffectiveCOA
 
     ''' <summary>
     ''' Runs Finproc_Trx_EffectiveCOA_Export for the group, entity and period, passing
-    ''' blnIsCOAWithSegment through.
+    ''' blnIsCOAWithSegment through. Errors are passed on to the caller.
     ''' </summary>
     Private Overloads Function gf_RetrieveRecord(ByRef lDataSet As DataSet, _
                                        ByRef sEntityCode As String, _
@@ -497,9 +497,6 @@ Public Class clsTrxEffectiveCOA
         Dim Fin_Period_CodeParameter As SqlParameter
         Dim IsCOAWithSegment As SqlParameter
         Dim strSQL As String
-
-        ' Errors are passed on to the caller.
-        lDataSet = New DataSet
 
         GroupCodeParameter = New SqlParameter("@GroupCode", SqlDbType.Int)
         EntityCodeparameter = New SqlParameter("@EntityCode", SqlDbType.Int)
