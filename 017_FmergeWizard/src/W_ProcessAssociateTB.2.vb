@@ -261,12 +261,7 @@ Partial Public Class W_ProcessAssociateTB
                     Exit Sub
                 End If
 
-                WizardInvisible()
-                With grpProgress
-                    .Visible = True
-                    .Dock = DockStyle.Fill
-                    .BackColor = Color.Transparent
-                End With
+                ShowProgressPage()
                 Refresh()
 
                 If pclsWProcessAssociateTB.gf_DeleteSelectedPreAcq(dgvPreAcqList, cboEntity, cboEntity.Text("Fin_Entity_Main_Code"), ProgressBarCOA, Name) Then
