@@ -174,12 +174,7 @@ Partial Public Class W_ProcessOBTB
                 End If
 
 
-                WizardInvisible()
-                With grpProgress
-                    .Visible = True
-                    .Dock = DockStyle.Fill
-                    .BackColor = Color.Transparent
-                End With
+                ShowProgressPage()
                 Refresh()
 
                 If pclsWProcessOBTB.gf_DeleteSelectedPreAcq(dgvPreAcqList, cboEntity, cboEntity.Text("Fin_Entity_Main_Code"), chkImportPreAcq, ProgressBarCOA, Me.Name) = True Then
