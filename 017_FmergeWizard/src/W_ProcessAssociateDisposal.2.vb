@@ -102,8 +102,7 @@ Partial Public Class W_ProcessAssociateDisposal
         ' the date and the rates are left as they are.
         If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(CInt(Me.cboPeriod.Text("Fin_Period_Code")), "EndDate")
-        Call clsExtended.gf_RetrieveCurrency(cboEntity, txtCurRate, txtCurCode, txtCurDesc, cboPeriod, "Closing")
-        Call clsExtended.gf_RetrieveCurrency(cboEntity, txtPLCurRate, txtPLCurCode, txtPLCurDesc, cboPeriod, "Average")
+        Call cboEntity_Validating(cboEntity, e)
     End Sub
 
     Private Sub dgSubsidiary_CellValidated(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgSubsidiary.CellValidated
