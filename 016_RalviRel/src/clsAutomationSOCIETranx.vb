@@ -579,7 +579,7 @@ Public Class clsAutomationSOCIETranx
         Dim iColCount As Integer
         Dim sSOCIE_Tranx_Main_Code, sFin_SOCIE_Tranx_Sub_Code As String
         Dim sTranxRptBlankRowVal, sFin_SOCIE_TranxType_Code As String
-        Dim sCode, sDesc, sTranxMainCode, sTranxMain, sRptBlankRow As String
+        Dim sTranxMainCode, sTranxMain, sRptBlankRow As String
         Dim sSQLCmdDtblTranxSub, sSQLCmdDtblTranxMain As String
         Dim drCheckDtblTranxMain(), drCheckDtblTranxSub() As DataRow
         Dim sCodeChk, sDescChk As String
@@ -780,12 +780,6 @@ Public Class clsAutomationSOCIETranx
                                 End If
 
                                 If bFlag = True Then
-                                    sCode = Trim(.Rows(iColCount).Item("Code"))
-                                    sCode = sCode.Replace("'", "''") 'Eg. Client's Name = Client''s Name
-
-                                    sDesc = Trim(.Rows(iColCount).Item("Description"))
-                                    sDesc = sDesc.Replace("'", "''")
-
                                     sTranxMainCode = Trim(.Rows(iColCount).Item("TranxMainCode"))
                                     sTranxMainCode = sTranxMainCode.Replace("'", "''")
 
