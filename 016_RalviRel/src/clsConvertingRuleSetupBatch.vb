@@ -1813,7 +1813,7 @@ Public Class clsConvertingRuleSetupBatch
             End If
 
         Catch ex As Exception
-            If xlApp IsNot Nothing Then gf_KillExcelProcess(xlApp, xlWorkBookError)
+            gf_KillExcelProcess(xlApp, xlWorkBookError)
             gclsError.gf_ErrorHandler(ex, False)
         End Try
     End Sub
