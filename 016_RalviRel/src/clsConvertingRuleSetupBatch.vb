@@ -803,11 +803,14 @@ Public Class clsConvertingRuleSetupBatch
                             dgvDetail.Rows(iRow).Cells("Status").Value = sErrorMsg
                             dgvDetail.Rows(iRow).Cells("Status").Style.BackColor = Color.Red
                             dgvDetail.Rows(iRow).Cells("Progress").Value = 0
-                            dtblExport1.Clear()
-                            dtblExport2.Clear()
-                            dtblExport3.Clear()
-                            dtblExport4.Clear()
                         End Try
+
+                        ' The four tables are reused for every company, so they are emptied
+                        ' here so that each workbook carries only its own company's rows.
+                        dtblExport1.Clear()
+                        dtblExport2.Clear()
+                        dtblExport3.Clear()
+                        dtblExport4.Clear()
 
                         If bExportSuccess = True Then
                             gf_ProgressBarHandle(dgvDetail, iRow, 25)
@@ -884,13 +887,6 @@ Public Class clsConvertingRuleSetupBatch
                             dgvDetail.Rows(iRow).Cells("Status").Value = "Completed. your template had been exported to " & sLocation
                             dgvDetail.Rows(iRow).Cells("Status").Style.BackColor = Color.LimeGreen
                             dgvDetail.Rows(iRow).Cells("Progress").Value = 100
-
-                            ' The four tables are reused for every company, so they are emptied
-                            ' here so that each workbook carries only its own company's rows.
-                            dtblExport1.Clear()
-                            dtblExport2.Clear()
-                            dtblExport3.Clear()
-                            dtblExport4.Clear()
 
                             Dim sYear As String = ""
                             Dim sPeriodNo As String = ""
