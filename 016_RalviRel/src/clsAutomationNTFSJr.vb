@@ -893,34 +893,39 @@ lblExist:
         Dim dsResult As DataSet
         Dim sErrMsg, sCodeStr, sDescStr As String
 
-        gf_ValidatedNTFSJEAllocation = False
-        sSql = ""
-        dsResult = New DataSet
+        Try
+            gf_ValidatedNTFSJEAllocation = False
+            sSql = ""
+            dsResult = New DataSet
 
-        sCodeStr = sCode
-        sCodeStr = sCodeStr.Replace("'", "''")
+            sCodeStr = sCode
+            sCodeStr = sCodeStr.Replace("'", "''")
 
-        sDescStr = sDesc
-        sDescStr = sDescStr.Replace("'", "''")
+            sDescStr = sDesc
+            sDescStr = sDescStr.Replace("'", "''")
 
-        'Check whether this NTFS JE Allocation Rule Setup is exists or not
-        sSql = "SELECT Fin_Notes_MJournalCode FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) " & _
-            "WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND NTFS_M_JournalCode = '" & _
-            sCodeStr & "' AND       NTFS_M_JournalDescription = '" & sDescStr & "'"
+            'Check whether this NTFS JE Allocation Rule Setup is exists or not
+            sSql = "SELECT Fin_Notes_MJournalCode FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) " & _
+                "WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND NTFS_M_JournalCode = '" & _
+                sCodeStr & "' AND       NTFS_M_JournalDescription = '" & sDescStr & "'"
 
-        dsResult = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
+            dsResult = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
 
-        With dsResult
-            If .Tables.Count > 0 Then
-                With .Tables(0)
-                    'If got this NTFS JE Allocation Rule setup record, the return result is true
-                    If .Rows.Count > 0 Then
-                        sFin_Notes_MJournalCode = .Rows(0).Item("Fin_Notes_MJournalCode")
-                        gf_ValidatedNTFSJEAllocation = True
-                    End If
-                End With
-            End If
-        End With
+            With dsResult
+                If .Tables.Count > 0 Then
+                    With .Tables(0)
+                        'If got this NTFS JE Allocation Rule setup record, the return result is true
+                        If .Rows.Count > 0 Then
+                            sFin_Notes_MJournalCode = .Rows(0).Item("Fin_Notes_MJournalCode")
+                            gf_ValidatedNTFSJEAllocation = True
+                        End If
+                    End With
+                End If
+            End With
+
+        Catch ex As Exception
+            Throw
+        End Try
 
     End Function
 
@@ -935,34 +940,39 @@ lblExist:
         Dim dsResult As DataSet
         Dim sErrMsg, sCodeStr, sDescStr As String
 
-        gf_ValidatedNTFSJEAllocationDuplicated = False
-        sSql = ""
-        dsResult = New DataSet
+        Try
+            gf_ValidatedNTFSJEAllocationDuplicated = False
+            sSql = ""
+            dsResult = New DataSet
 
-        sCodeStr = sCode
-        sCodeStr = sCodeStr.Replace("'", "''")
+            sCodeStr = sCode
+            sCodeStr = sCodeStr.Replace("'", "''")
 
-        sDescStr = sDesc
-        sDescStr = sDescStr.Replace("'", "''")
+            sDescStr = sDesc
+            sDescStr = sDescStr.Replace("'", "''")
 
-        'Check whether this NTFS JE Allocation Rule Setup is duplicated
-        sSql = "SELECT * FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) " & _
-            "WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND " & _
-                "NTFS_M_JournalCode = '" & sCodeStr & "' AND       " & _
-                "NTFS_M_JournalDescription <> '" & sDescStr & "'"
+            'Check whether this NTFS JE Allocation Rule Setup is duplicated
+            sSql = "SELECT * FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) " & _
+                "WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND " & _
+                    "NTFS_M_JournalCode = '" & sCodeStr & "' AND       " & _
+                    "NTFS_M_JournalDescription <> '" & sDescStr & "'"
 
-        dsResult = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
+            dsResult = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
 
-        With dsResult
-            If .Tables.Count > 0 Then
-                With .Tables(0)
-                    'If duplicated, return True
-                    If .Rows.Count > 0 Then
-                        gf_ValidatedNTFSJEAllocationDuplicated = True
-                    End If
-                End With
-            End If
-        End With
+            With dsResult
+                If .Tables.Count > 0 Then
+                    With .Tables(0)
+                        'If duplicated, return True
+                        If .Rows.Count > 0 Then
+                            gf_ValidatedNTFSJEAllocationDuplicated = True
+                        End If
+                    End With
+                End If
+            End With
+
+        Catch ex As Exception
+            Throw
+        End Try
 
     End Function
 
@@ -977,34 +987,39 @@ lblExist:
         Dim dsResult As DataSet
         Dim sErrMsg, sCodeStr, sDescStr As String
 
-        gf_ValidatedNTFSJEAllocationDescDuplicated = False
-        sSql = ""
-        dsResult = New DataSet
+        Try
+            gf_ValidatedNTFSJEAllocationDescDuplicated = False
+            sSql = ""
+            dsResult = New DataSet
 
-        sCodeStr = sCode
-        sCodeStr = sCodeStr.Replace("'", "''")
+            sCodeStr = sCode
+            sCodeStr = sCodeStr.Replace("'", "''")
 
-        sDescStr = sDesc
-        sDescStr = sDescStr.Replace("'", "''")
+            sDescStr = sDesc
+            sDescStr = sDescStr.Replace("'", "''")
 
-        'Check whether this NTFS JE Allocation Rule Setup is duplicated
-        sSql = "SELECT * FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) " & _
-            "WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND " & _
-                "NTFS_M_JournalCode <> '" & sCodeStr & "' AND       " & _
-                "NTFS_M_JournalDescription = '" & sDescStr & "'"
+            'Check whether this NTFS JE Allocation Rule Setup is duplicated
+            sSql = "SELECT * FROM M_NotesV2_Journal_Setup_Main WITH (NOLOCK) " & _
+                "WHERE GroupCode = '" & FMergeBusiness.clsData.GroupId & "' AND " & _
+                    "NTFS_M_JournalCode <> '" & sCodeStr & "' AND       " & _
+                    "NTFS_M_JournalDescription = '" & sDescStr & "'"
 
-        dsResult = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
+            dsResult = FMergeBusiness.clsConnection.gf_ExecuteDataset(sSql)
 
-        With dsResult
-            If .Tables.Count > 0 Then
-                With .Tables(0)
-                    'If duplicated, return True
-                    If .Rows.Count > 0 Then
-                        gf_ValidatedNTFSJEAllocationDescDuplicated = True
-                    End If
-                End With
-            End If
-        End With
+            With dsResult
+                If .Tables.Count > 0 Then
+                    With .Tables(0)
+                        'If duplicated, return True
+                        If .Rows.Count > 0 Then
+                            gf_ValidatedNTFSJEAllocationDescDuplicated = True
+                        End If
+                    End With
+                End If
+            End With
+
+        Catch ex As Exception
+            Throw
+        End Try
 
     End Function
 
