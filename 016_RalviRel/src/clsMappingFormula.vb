@@ -7,9 +7,6 @@ Imports FMergeBusiness
 ''' </summary>
 Public Class clsMappingFormula
 
-    Private msDefaultGroupCode As String
-    Private msDefaultEntityCode As String
-
     ''' <summary>
     ''' Binds the formulas of the group and entity to the grid and turns the code and description
     ''' columns into lookup columns.
@@ -639,8 +636,6 @@ Public Class clsMappingFormula
         Try
             gf_RetrieveRecord = True
 
-            msDefaultGroupCode = sGroupCode
-            msDefaultEntityCode = sEntityCode
             sSQL = "SELECT * FROM M_COAFormula WITH (NOLOCK) WHERE GroupCode = '" & gf_SqlText(sGroupCode) & "' AND EntityCode = '" & gf_SqlText(sEntityCode) & "'"
             dsDataSet = clsConnection.gf_ExecuteDataset(sSQL)
 
@@ -669,7 +664,7 @@ Public Class clsMappingFormula
                                     ' and description. A part that is not found stays blank, and
                                     ' the row is then skipped by validation and saving until it is
                                     ' filled in.
-                                    iFromAccCode = clsExtended.IsDBNumberNothing(gf_RetrieveRecord("COAMapping", CStr(Trim(CStr(.Rows(iCounter).Item("FromAccCode")))), CStr(Trim(CStr(.Rows(iCounter).Item("FromDesc"))))))
+                                    iFromAccCode = clsExtended.IsDBNumberNothing(gf_RetrieveRecord("COAMapping", CStr(Trim(CStr(.Rows(iCounter).Item("FromAccCode")))), CStr(Trim(CStr(.Rows(iCounter).Item("FromDesc")))), sGroupCode, sEntityCode))
                                     If iFromAccCode > 0 Then
                                         dgvMapFormula.Rows(iCounter).Cells(1).Value = CStr(Trim(CStr(.Rows(iCounter).Item("FromAccCode"))))
                                         dgvMapFormula.Rows(iCounter).Cells(1).Tag = CStr(Trim(CStr(.Rows(iCounter).Item("FromDesc"))))
@@ -681,7 +676,7 @@ Public Class clsMappingFormula
                                     End If
 
                                     Dim iToAccCode As Integer
-                                    iToAccCode = clsExtended.IsDBNumberNothing(gf_RetrieveRecord("COAMapping", CStr(Trim(CStr(.Rows(iCounter).Item("ToAccCode")))), CStr(Trim(CStr(.Rows(iCounter).Item("ToDesc"))))))
+                                    iToAccCode = clsExtended.IsDBNumberNothing(gf_RetrieveRecord("COAMapping", CStr(Trim(CStr(.Rows(iCounter).Item("ToAccCode")))), CStr(Trim(CStr(.Rows(iCounter).Item("ToDesc")))), sGroupCode, sEntityCode))
                                     If iToAccCode > 0 Then
                                         dgvMapFormula.Rows(iCounter).Cells(4).Tag = CStr(Trim(CStr(.Rows(iCounter).Item("ToDesc"))))
                                         dgvMapFormula.Rows(iCounter).Cells(4).Value = CStr(Trim(CStr(.Rows(iCounter).Item("ToAccCode"))))
@@ -690,7 +685,7 @@ Public Class clsMappingFormula
                                     End If
 
                                     Dim lvl1 As Integer
-                                    lvl1 = clsExtended.IsDBNumberNothing(gf_RetrieveRecord("Level1", CStr(Trim(CStr(.Rows(iCounter).Item("COA_LevelOne_Code")))), CStr(Trim(CStr(.Rows(iCounter).Item("Description")))))) ' Level one code
+                                    lvl1 = clsExtended.IsDBNumberNothing(gf_RetrieveRecord("Level1", CStr(Trim(CStr(.Rows(iCounter).Item("COA_LevelOne_Code")))), CStr(Trim(CStr(.Rows(iCounter).Item("Description")))), sGroupCode, sEntityCode)) ' Level one code
                                     If lvl1 > 0 Then
                                         ' Unlike the accounts, level one keeps the internal key
                                         ' found here, as column 7 does when loaded from
@@ -759,7 +754,7 @@ Public Class clsMappingFormula
     ''' Returns the internal key of the first match, or 0 when nothing matches or the query fails.
     ''' Any type other than "COAMapping" is looked up in M_COA_LevelOne.
     ''' </summary>
-    Private Function gf_RetrieveRecord(ByRef sType As String, ByRef sCode As String, ByRef sDescription As String) As Integer
+    Private Function gf_RetrieveRecord(ByRef sType As String, ByRef sCode As String, ByRef sDescription As String, ByRef sGroupCode As String, ByRef sEntityCode As String) As Integer
         '***********************************************************************************
         'Description:       Get codes
         '                   
@@ -772,10 +767,10 @@ Public Class clsMappingFormula
             sSQL = ""
             If sType = "COAMapping" Then
                 sSQL = "SELECT * FROM Trx_COAMapping WITH (NOLOCK) WHERE AccSource = '" & gf_SqlText(sCode) & "' AND Description = '" & gf_SqlText(sDescription) & "'" & _
-                       " AND GroupCode = '" & gf_SqlText(msDefaultGroupCode) & "' AND EntityCode = '" & gf_SqlText(msDefaultEntityCode) & "'"
+                       " AND GroupCode = '" & gf_SqlText(sGroupCode) & "' AND EntityCode = '" & gf_SqlText(sEntityCode) & "'"
             Else
                 sSQL = "SELECT * FROM M_COA_LevelOne WITH (NOLOCK) WHERE COA_LevelOne_Code = '" & gf_SqlText(sCode) & "' AND Description = '" & gf_SqlText(sDescription) & "'" & _
-                       " AND GroupCode = '" & gf_SqlText(msDefaultGroupCode) & "'"
+                       " AND GroupCode = '" & gf_SqlText(sGroupCode) & "'"
             End If
 
             dsDataSet = clsConnection.gf_ExecuteDataset(sSQL)
