@@ -71,7 +71,7 @@ Public Class clsRptPackageCommon
         Catch ex As Exception
             MsgBox(ex.Message)
             gf_CreateExcelFile = False
-            If xlApp IsNot Nothing Then Call clsExtended.gf_KillExcelProcess(xlApp, xlWkBk)
+            Call clsExtended.gf_KillExcelProcess(xlApp, xlWkBk)
         End Try
     End Function
 
@@ -157,7 +157,7 @@ Public Class clsRptPackageCommon
         Catch ex As Exception
             MsgBox(ex.Message)
             gf_RemoveUnwantedWorksheet = False
-            If xlApp IsNot Nothing Then Call clsExtended.gf_KillExcelProcess(xlApp, xlWkBk)
+            Call clsExtended.gf_KillExcelProcess(xlApp, xlWkBk)
         End Try
     End Function
 
