@@ -767,13 +767,13 @@ Public Class clsMappingFormula
             sSQL = ""
             If sType = "COAMapping" Then
                 sSQL = "SELECT * FROM Trx_COAMapping WITH (NOLOCK) WHERE AccSource = '" & gf_SqlText(sCode) & "' AND Description = '" & gf_SqlText(sDescription) & "'" & _
-                       " AND GroupCode = '" & gf_SqlText(sGroupCode) & "' AND EntityCode = '" & gf_SqlText(sEntityCode) & "'"
+                       " AND GroupCode = @GroupCode AND EntityCode = @EntityCode"
             Else
                 sSQL = "SELECT * FROM M_COA_LevelOne WITH (NOLOCK) WHERE COA_LevelOne_Code = '" & gf_SqlText(sCode) & "' AND Description = '" & gf_SqlText(sDescription) & "'" & _
-                       " AND GroupCode = '" & gf_SqlText(sGroupCode) & "'"
+                       " AND GroupCode = @GroupCode"
             End If
 
-            dsDataSet = clsConnection.gf_ExecuteDataset(sSQL)
+            dsDataSet = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.Text, sSQL, New SqlParameter("@GroupCode", sGroupCode), New SqlParameter("@EntityCode", sEntityCode))
 
             With dsDataSet
                 If .Tables.Count > 0 Then
