@@ -992,33 +992,37 @@ Public Class clsMDCFCategory
     End Function
 
     Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String) As String
+        Try
 
-        gf_RetrieveRecord = ""
+            gf_RetrieveRecord = ""
 
-        Dim strsql As String
-        Dim ds As New DataSet
-        Dim dt As DataTable
+            Dim strsql As String
+            Dim ds As New DataSet
+            Dim dt As DataTable
 
-        strsql = "SELECT Code FROM M_DCF_Category_Main WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "'" & _
-                    " AND Fin_DCF_Category_Code = '" & sFinCode & "'"
+            strsql = "SELECT Code FROM M_DCF_Category_Main WITH (NOLOCK) WHERE GroupCode = '" & GroupId & "'" & _
+                        " AND Fin_DCF_Category_Code = '" & sFinCode & "'"
 
-        ds = gf_ExecuteDataset(strsql)
+            ds = gf_ExecuteDataset(strsql)
 
-        With ds
-            If .Tables.Count > 0 Then
+            With ds
+                If .Tables.Count > 0 Then
 
-                dt = .Tables(0)
+                    dt = .Tables(0)
 
-                If dt.Rows.Count > 0 Then
-                    gf_RetrieveRecord = Trim(dt.Rows(0).Item("Code"))
+                    If dt.Rows.Count > 0 Then
+                        gf_RetrieveRecord = Trim(dt.Rows(0).Item("Code"))
+                    End If
+
+                    dt = Nothing
                 End If
+            End With
 
-                dt = Nothing
-            End If
-        End With
+            ds = Nothing
 
-        ds = Nothing
-
+        Catch ex As Exception
+            Throw
+        End Try
     End Function
 
     Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, _

@@ -311,28 +311,32 @@ Partial Public Class clsMInterCoDivMain
     ''' passed on to the caller as an exception.
     ''' </summary>
     Private Overloads Function gf_RetrieveRecord(ByRef sFinCode As String, ByRef sExistingCode As String) As Boolean
-        Dim dsResult As New DataSet
-        Dim sSQLstmt As String
+        Try
+            Dim dsResult As New DataSet
+            Dim sSQLstmt As String
 
-        ' Values are embedded in the SQL text with single quotes doubled, so a quote inside
-        ' GroupId or sFinCode stays inside the string literal.
-        sSQLstmt = "SELECT Code" _
-            & " FROM M_InterCoDiv_Main WITH (NOLOCK)" _
-            & " WHERE GroupCode = '" & Replace(CStr(GroupId), "'", "''") & "'" _
-            & " AND Fin_InterCoDiv_Code = '" & Replace(sFinCode, "'", "''") & "'"
-        dsResult = gf_ExecuteDataset(sSQLstmt)
+            ' Values are embedded in the SQL text with single quotes doubled, so a quote inside
+            ' GroupId or sFinCode stays inside the string literal.
+            sSQLstmt = "SELECT Code" _
+                & " FROM M_InterCoDiv_Main WITH (NOLOCK)" _
+                & " WHERE GroupCode = '" & Replace(CStr(GroupId), "'", "''") & "'" _
+                & " AND Fin_InterCoDiv_Code = '" & Replace(sFinCode, "'", "''") & "'"
+            dsResult = gf_ExecuteDataset(sSQLstmt)
 
-        With dsResult
-            If .Tables.Count > 0 Then
-                With .Tables(0)
-                    If .Rows.Count > 0 Then
-                        ' Only the first matching row is used, trimmed of padding.
-                        sExistingCode = Trim(.Rows(0)("Code"))
-                    End If
-                End With
-            End If
-        End With
+            With dsResult
+                If .Tables.Count > 0 Then
+                    With .Tables(0)
+                        If .Rows.Count > 0 Then
+                            ' Only the first matching row is used, trimmed of padding.
+                            sExistingCode = Trim(.Rows(0)("Code"))
+                        End If
+                    End With
+                End If
+            End With
 
+        Catch ex As Exception
+            Throw
+        End Try
     End Function
 
     '********************************************************************************

@@ -519,27 +519,32 @@ ByRef txtDr As DrateTix.FMerge_TextBox, ByRef txtCr As DrateTix.FMerge_TextBox) 
         Dim iNoOfBatch As Integer
         Dim sSQL As String
 
-        sSQL = "SELECT COUNT(*) as NoOfBatch FROM M_Entity_TBFormatProfile WITH (NOLOCK) " & _
-               "WHERE GroupCode = '" & GroupId & "'"
+        Try
+            sSQL = "SELECT COUNT(*) as NoOfBatch FROM M_Entity_TBFormatProfile WITH (NOLOCK) " & _
+                   "WHERE GroupCode = '" & GroupId & "'"
 
-        dsBatch = clsConnection.gf_ExecuteDataset(sSQL)
+            dsBatch = clsConnection.gf_ExecuteDataset(sSQL)
 
-        With dsBatch
-            If .Tables.Count > 0 Then
-                With .Tables(0)
-                    If .Rows.Count > 0 Then
-                        ' COUNT(*) always returns exactly one row, so this read happens
-                        ' whenever the query succeeds.
-                        iNoOfBatch = .Rows(0)("NoOfBatch")
-                        If iNoOfBatch > 0 Then
-                            gf_RetrieveDeleteRecord = 1
-                        Else
-                            gf_RetrieveDeleteRecord = 0
+            With dsBatch
+                If .Tables.Count > 0 Then
+                    With .Tables(0)
+                        If .Rows.Count > 0 Then
+                            ' COUNT(*) always returns exactly one row, so this read happens
+                            ' whenever the query succeeds.
+                            iNoOfBatch = .Rows(0)("NoOfBatch")
+                            If iNoOfBatch > 0 Then
+                                gf_RetrieveDeleteRecord = 1
+                            Else
+                                gf_RetrieveDeleteRecord = 0
+                            End If
                         End If
-                    End If
-                End With
-            End If
-        End With
+                    End With
+                End If
+            End With
+
+        Catch ex As Exception
+            Throw
+        End Try
 
     End Function
 

@@ -345,35 +345,39 @@ Public Class clsOCIAssociateForex
         Dim dsResult As DataSet
         Dim intNoOfBatch As Integer
 
-        Dim strBatchName As String
+        Try
+            Dim strBatchName As String
 
-        dsResult = New DataSet()
-        gf_RetrieveDeleteRecord = 0
+            dsResult = New DataSet()
+            gf_RetrieveDeleteRecord = 0
 
-        ' Single quotes are doubled because the name is embedded in a SQL literal. "A'B"
-        ' becomes "A''B".
-        strBatchName = sBatchName.Replace("'", "''")
-        ' Unlike the batch lookup list, this count is limited to the W_OCIAssociateForex type.
-        ' A batch of the same name under another type is not counted.
-        sQuery = "SELECT COUNT(*) as NoOfBatch FROM Trx_OCI_AssoJV_Batch_Main WITH (NOLOCK) WHERE GroupCode = '" & clsData.GroupId & "' AND BatchName = '" & strBatchName & "' AND " & _
-                 "      W_Type = 'W_OCIAssociateForex'"
+            ' Single quotes are doubled because the name is embedded in a SQL literal. "A'B"
+            ' becomes "A''B".
+            strBatchName = sBatchName.Replace("'", "''")
+            ' Unlike the batch lookup list, this count is limited to the W_OCIAssociateForex type.
+            ' A batch of the same name under another type is not counted.
+            sQuery = "SELECT COUNT(*) as NoOfBatch FROM Trx_OCI_AssoJV_Batch_Main WITH (NOLOCK) WHERE GroupCode = '" & clsData.GroupId & "' AND BatchName = '" & strBatchName & "' AND " & _
+                     "      W_Type = 'W_OCIAssociateForex'"
 
-        dsResult = clsConnection.gf_ExecuteDataset(sQuery)
-        If dsResult.Tables.Count > 0 Then
-            With dsResult
-                With .Tables(0)
-                    If .Rows.Count > 0 Then
-                        intNoOfBatch = .Rows(0).Item("NoOfBatch")
+            dsResult = clsConnection.gf_ExecuteDataset(sQuery)
+            If dsResult.Tables.Count > 0 Then
+                With dsResult
+                    With .Tables(0)
+                        If .Rows.Count > 0 Then
+                            intNoOfBatch = .Rows(0).Item("NoOfBatch")
 
-                        If intNoOfBatch > 0 Then
-                            gf_RetrieveDeleteRecord = 1
-                        Else
-                            gf_RetrieveDeleteRecord = 0
+                            If intNoOfBatch > 0 Then
+                                gf_RetrieveDeleteRecord = 1
+                            Else
+                                gf_RetrieveDeleteRecord = 0
+                            End If
                         End If
-                    End If
+                    End With
                 End With
-            End With
-        End If
+            End If
+        Catch ex As Exception
+            Throw
+        End Try
     End Function
 
     Public Function gf_RetrieveRecord(ByRef dgvDetail As FMerge_DataGridViewEntry, ByRef cboBatch As FMerge_LookUp, ByRef txtAggregate As FMerge_TextBox, ByRef chkAll As CheckBox, Optional ByRef bBatchValidate As Boolean = False, Optional ByRef chkShowAll As CheckBox = Nothing, Optional ByRef bIsValidatedData As Boolean = False) As Boolean
