@@ -836,50 +836,55 @@ Public Class clsBatchRptIntercoDetails
 
                     xlApp.Visible = False
 
-                    For Each xlWorkSheet In xlWorkBook.Worksheets
-                        ' DisplayGridlines, FreezePanes and Select act on the active window,
-                        ' so each sheet must be active before they are set.
-                        xlWorkSheet.Activate()
-                        xlApp.ActiveWindow.DisplayGridlines = True
+                    Try
+                        For Each xlWorkSheet In xlWorkBook.Worksheets
+                            ' DisplayGridlines, FreezePanes and Select act on the active window,
+                            ' so each sheet must be active before they are set.
+                            xlWorkSheet.Activate()
+                            xlApp.ActiveWindow.DisplayGridlines = True
 
-                        'ADD SUBHEADING
-                        xlWorkSheet.Range("A1").EntireRow.Insert()
-                        xlWorkSheet.Range("A1").EntireRow.WrapText = False
-                        xlWorkSheet.Cells(1, 1) = "Transaction - " & sCurrency
-                        xlWorkSheet.Cells(1, 1).Font.Bold = True
-                        xlWorkSheet.Cells(1, 1).Font.Size = 8
+                            'ADD SUBHEADING
+                            xlWorkSheet.Range("A1").EntireRow.Insert()
+                            xlWorkSheet.Range("A1").EntireRow.WrapText = False
+                            xlWorkSheet.Cells(1, 1) = "Transaction - " & sCurrency
+                            xlWorkSheet.Cells(1, 1).Font.Bold = True
+                            xlWorkSheet.Cells(1, 1).Font.Size = 8
 
-                        xlWorkSheet.Range("A2").EntireRow.Insert()
-                        xlWorkSheet.Range("A2").EntireRow.WrapText = False
-                        xlWorkSheet.Cells(2, 1) = "In the book of entity - " & cboEntity.Text("Description")
-                        xlWorkSheet.Cells(2, 1).Font.Bold = True
-                        xlWorkSheet.Cells(2, 1).Font.Size = 8
+                            xlWorkSheet.Range("A2").EntireRow.Insert()
+                            xlWorkSheet.Range("A2").EntireRow.WrapText = False
+                            xlWorkSheet.Cells(2, 1) = "In the book of entity - " & cboEntity.Text("Description")
+                            xlWorkSheet.Cells(2, 1).Font.Bold = True
+                            xlWorkSheet.Cells(2, 1).Font.Size = 8
 
-                        'Aditional heading
-                        'rename worksheet purpose
-                        xlWorkSheet.Range("A3").EntireRow.WrapText = False
+                            'Aditional heading
+                            'rename worksheet purpose
+                            xlWorkSheet.Range("A3").EntireRow.WrapText = False
 
-                        xlWorkSheet.Range("A4").EntireRow.Insert()
-                        xlWorkSheet.Range("A4").EntireRow.WrapText = False
-                        xlWorkSheet.Cells(4, 1) = sHeading
-                        xlWorkSheet.Cells(4, 1).Font.Bold = True
-                        xlWorkSheet.Cells(4, 1).Font.Size = 8
+                            xlWorkSheet.Range("A4").EntireRow.Insert()
+                            xlWorkSheet.Range("A4").EntireRow.WrapText = False
+                            xlWorkSheet.Cells(4, 1) = sHeading
+                            xlWorkSheet.Cells(4, 1).Font.Bold = True
+                            xlWorkSheet.Cells(4, 1).Font.Size = 8
 
-                        ' The sheet takes its name from the report text in the row deleted
-                        ' just below. Excel rejects names over 31 characters or with
-                        ' characters such as / \ ? * [ ], and the catch below then takes over.
-                        xlWorkSheet.Name = xlWorkSheet.Cells(5, 1).text()
-                        xlWorkSheet.Range("A5").EntireRow.Delete()
+                            ' The sheet takes its name from the report text in the row deleted
+                            ' just below. Excel rejects names over 31 characters or with
+                            ' characters such as / \ ? * [ ], and the outer catch then takes over.
+                            xlWorkSheet.Name = xlWorkSheet.Cells(5, 1).text()
+                            xlWorkSheet.Range("A5").EntireRow.Delete()
 
-                        'Freeze Panel
-                        ' freeze panel for the detail
-                        If sLevel <> "1" Then
-                            ' D9 freezes the first eight rows and the first three columns.
-                            ' Only the detailed layout gets this.
-                            xlWorkSheet.Range("D9").Select()
-                            xlApp.ActiveWindow.FreezePanes = True
-                        End If
-                    Next
+                            'Freeze Panel
+                            ' freeze panel for the detail
+                            If sLevel <> "1" Then
+                                ' D9 freezes the first eight rows and the first three columns.
+                                ' Only the detailed layout gets this.
+                                xlWorkSheet.Range("D9").Select()
+                                xlApp.ActiveWindow.FreezePanes = True
+                            End If
+                        Next
+
+                    Catch ex As Exception
+                        Throw
+                    End Try
 
 
                     ' focus to first tab in excel

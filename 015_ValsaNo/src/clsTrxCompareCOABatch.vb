@@ -1014,15 +1014,20 @@ Public Class clsTrxCompareCOABatch
     ''' </summary>
     Private Sub gf_RetrieveCOA(ByRef dsCOA As DataSet)
         Dim strSQL As String = ""
-        Dim ds As New DataSet
-        strSQL = "SELECT Fin_COA_Code, COA_Code, A.Description FROM M_COA_LevelFour A WITH (NOLOCK)" & _
-            " INNER JOIN M_COA_LevelThree B WITH (NOLOCK) ON " & _
-            "     A.Fin_COA_LevelThree_Code = B.Fin_COA_LevelThree_Code " & _
-            "     INNER JOIN M_COA_LevelTwo C WITH (NOLOCK) ON B.Fin_COA_LevelTwo_Code = C.Fin_COA_LevelTwo_Code " & _
-            "     INNER JOIN M_COA_LevelOne D WITH (NOLOCK) ON C.Fin_COA_LevelOne_Code = D.Fin_COA_LevelOne_Code " & _
-            "WHERE A.GroupCode = '" & GroupId & "'"
+        Try
+            Dim ds As New DataSet
+            strSQL = "SELECT Fin_COA_Code, COA_Code, A.Description FROM M_COA_LevelFour A WITH (NOLOCK)" & _
+                " INNER JOIN M_COA_LevelThree B WITH (NOLOCK) ON " & _
+                "     A.Fin_COA_LevelThree_Code = B.Fin_COA_LevelThree_Code " & _
+                "     INNER JOIN M_COA_LevelTwo C WITH (NOLOCK) ON B.Fin_COA_LevelTwo_Code = C.Fin_COA_LevelTwo_Code " & _
+                "     INNER JOIN M_COA_LevelOne D WITH (NOLOCK) ON C.Fin_COA_LevelOne_Code = D.Fin_COA_LevelOne_Code " & _
+                "WHERE A.GroupCode = '" & GroupId & "'"
 
-        dsCOA = clsConnection.gf_ExecuteDataset(strSQL)
+            dsCOA = clsConnection.gf_ExecuteDataset(strSQL)
+
+        Catch ex As Exception
+            Throw
+        End Try
     End Sub
 
     ''' <summary>

@@ -492,25 +492,29 @@ Public Class clsTrxEffectiveCOA
                                        ByRef sEntityCode As String, _
                                        ByRef sFin_Period_Code As String, _
                                        ByRef blnIsCOAWithSegment As Boolean) As Boolean
-        Dim GroupCodeParameter As SqlParameter
-        Dim EntityCodeparameter As SqlParameter
-        Dim Fin_Period_CodeParameter As SqlParameter
-        Dim IsCOAWithSegment As SqlParameter
-        Dim strSQL As String
+        Try
+            Dim GroupCodeParameter As SqlParameter
+            Dim EntityCodeparameter As SqlParameter
+            Dim Fin_Period_CodeParameter As SqlParameter
+            Dim IsCOAWithSegment As SqlParameter
+            Dim strSQL As String
 
-        GroupCodeParameter = New SqlParameter("@GroupCode", SqlDbType.Int)
-        EntityCodeparameter = New SqlParameter("@EntityCode", SqlDbType.Int)
-        Fin_Period_CodeParameter = New SqlParameter("@Fin_Period_Code", SqlDbType.Int)
-        IsCOAWithSegment = New SqlParameter("@IsCOAWithSegment", SqlDbType.Bit)
+            GroupCodeParameter = New SqlParameter("@GroupCode", SqlDbType.Int)
+            EntityCodeparameter = New SqlParameter("@EntityCode", SqlDbType.Int)
+            Fin_Period_CodeParameter = New SqlParameter("@Fin_Period_Code", SqlDbType.Int)
+            IsCOAWithSegment = New SqlParameter("@IsCOAWithSegment", SqlDbType.Bit)
 
-        GroupCodeParameter.Value = GroupId
-        EntityCodeparameter.Value = sEntityCode
-        Fin_Period_CodeParameter.Value = sFin_Period_Code
-        IsCOAWithSegment.Value = blnIsCOAWithSegment
+            GroupCodeParameter.Value = GroupId
+            EntityCodeparameter.Value = sEntityCode
+            Fin_Period_CodeParameter.Value = sFin_Period_Code
+            IsCOAWithSegment.Value = blnIsCOAWithSegment
 
-        lDataSet = FMergeBusiness.clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Trx_EffectiveCOA_Export", _
-                                                       New SqlParameter() {GroupCodeParameter, _
-                                       EntityCodeparameter, Fin_Period_CodeParameter, IsCOAWithSegment})
+            lDataSet = FMergeBusiness.clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Trx_EffectiveCOA_Export", _
+                                                           New SqlParameter() {GroupCodeParameter, _
+                                           EntityCodeparameter, Fin_Period_CodeParameter, IsCOAWithSegment})
+        Catch ex As Exception
+            Throw
+        End Try
     End Function
 
     ''' <summary>

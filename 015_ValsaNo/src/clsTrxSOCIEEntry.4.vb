@@ -472,45 +472,50 @@ Partial Public Class clsTrxSOCIEEntry
         Dim oDS As DataSet
 
 
-        oDS = New DataSet
+        Try
+            oDS = New DataSet
 
-        ' The LEFT JOINs keep records that have no sub group or entity. The ISNULL calls make
-        ' those appear as 0 and "", which is what gf_SaveRecord compares against. Single
-        ' quotes in sFinCode are doubled before it is placed in the text.
-        Sql = "SELECT A.Fin_Period_Code, FiscalPeriod, " & _
-              "D.Fin_SOCIE_MainCategoryCode, D.Description AS MainCategory, " & _
-              "       C.Fin_SOCIE_SubCategoryCode, C.Description AS SubCategory, ISNULL(A.SubGroupCode,0) AS SubGroupCode, " & _
-              "       ISNULL(E.Description,'') AS SubGroup, ISNULL(A.EntityCode,0) AS EntityCode, ISNULL(F.Description,'') AS Entity " & _
-              "FROM Trx_SOCIE_Main A WITH (NOLOCK) INNER JOIN M_Period B WITH (NOLOCK) ON A.Fin_Period_Code = B.Fin_Period_Code " & _
-              "     INNER JOIN M_SOCIE_SubCategory_Main C WITH (NOLOCK) ON A.Fin_SOCIE_SubCategoryCode = C.Fin_SOCIE_SubCategoryCode " & _
-              "     INNER JOIN M_SOCIE_MainCategory D WITH (NOLOCK) ON C.Fin_SOCIE_MainCategoryCode = D.Fin_SOCIE_MainCategoryCode " & _
-              "     LEFT JOIN M_Entity_Details E WITH (NOLOCK) ON ISNULL(A.SubGroupCode,0) = E.Fin_Entity_Main_Code " & _
-              "     LEFT JOIN M_Entity_Main F WITH (NOLOCK) ON ISNULL(A.EntityCode,0) = F.Fin_Entity_Main_Code" & _
-              " WHERE A.GroupCode = '" & GroupId & "' AND Fin_SOCIE_Code = '" & Replace(sFinCode, "'", "''") & "'"
+            ' The LEFT JOINs keep records that have no sub group or entity. The ISNULL calls make
+            ' those appear as 0 and "", which is what gf_SaveRecord compares against. Single
+            ' quotes in sFinCode are doubled before it is placed in the text.
+            Sql = "SELECT A.Fin_Period_Code, FiscalPeriod, " & _
+                  "D.Fin_SOCIE_MainCategoryCode, D.Description AS MainCategory, " & _
+                  "       C.Fin_SOCIE_SubCategoryCode, C.Description AS SubCategory, ISNULL(A.SubGroupCode,0) AS SubGroupCode, " & _
+                  "       ISNULL(E.Description,'') AS SubGroup, ISNULL(A.EntityCode,0) AS EntityCode, ISNULL(F.Description,'') AS Entity " & _
+                  "FROM Trx_SOCIE_Main A WITH (NOLOCK) INNER JOIN M_Period B WITH (NOLOCK) ON A.Fin_Period_Code = B.Fin_Period_Code " & _
+                  "     INNER JOIN M_SOCIE_SubCategory_Main C WITH (NOLOCK) ON A.Fin_SOCIE_SubCategoryCode = C.Fin_SOCIE_SubCategoryCode " & _
+                  "     INNER JOIN M_SOCIE_MainCategory D WITH (NOLOCK) ON C.Fin_SOCIE_MainCategoryCode = D.Fin_SOCIE_MainCategoryCode " & _
+                  "     LEFT JOIN M_Entity_Details E WITH (NOLOCK) ON ISNULL(A.SubGroupCode,0) = E.Fin_Entity_Main_Code " & _
+                  "     LEFT JOIN M_Entity_Main F WITH (NOLOCK) ON ISNULL(A.EntityCode,0) = F.Fin_Entity_Main_Code" & _
+                  " WHERE A.GroupCode = '" & GroupId & "' AND Fin_SOCIE_Code = '" & Replace(sFinCode, "'", "''") & "'"
 
-        oDS = gf_ExecuteDataSet(Sql)
+            oDS = gf_ExecuteDataSet(Sql)
 
-        With oDS
+            With oDS
 
-            If .Tables.Count > 0 Then
-                Dim dTable As DataTable = .Tables(0)
-                If dTable.Rows.Count > 0 Then
-                    ' The integer codes are stored as strings here, for example 12 becomes
-                    ' "12", which is the form used in the comparisons in gf_SaveRecord.
-                    sFinPeriodCode = dTable.Rows(0).Item("Fin_Period_Code")
-                    sFiscalPeriod = dTable.Rows(0).Item("FiscalPeriod")
-                    sMainCategoryCode = dTable.Rows(0).Item("Fin_SOCIE_MainCategoryCode")
-                    sMainCategory = dTable.Rows(0).Item("MainCategory")
-                    sSubCategoryCode = dTable.Rows(0).Item("Fin_SOCIE_SubCategoryCode")
-                    sSubCategory = dTable.Rows(0).Item("SubCategory")
-                    sSubGroupCode = dTable.Rows(0).Item("SubGroupCode")
-                    sSubGroup = dTable.Rows(0).Item("SubGroup")
-                    sEntityCode = dTable.Rows(0).Item("EntityCode")
-                    sEntity = dTable.Rows(0).Item("Entity")
+                If .Tables.Count > 0 Then
+                    Dim dTable As DataTable = .Tables(0)
+                    If dTable.Rows.Count > 0 Then
+                        ' The integer codes are stored as strings here, for example 12 becomes
+                        ' "12", which is the form used in the comparisons in gf_SaveRecord.
+                        sFinPeriodCode = dTable.Rows(0).Item("Fin_Period_Code")
+                        sFiscalPeriod = dTable.Rows(0).Item("FiscalPeriod")
+                        sMainCategoryCode = dTable.Rows(0).Item("Fin_SOCIE_MainCategoryCode")
+                        sMainCategory = dTable.Rows(0).Item("MainCategory")
+                        sSubCategoryCode = dTable.Rows(0).Item("Fin_SOCIE_SubCategoryCode")
+                        sSubCategory = dTable.Rows(0).Item("SubCategory")
+                        sSubGroupCode = dTable.Rows(0).Item("SubGroupCode")
+                        sSubGroup = dTable.Rows(0).Item("SubGroup")
+                        sEntityCode = dTable.Rows(0).Item("EntityCode")
+                        sEntity = dTable.Rows(0).Item("Entity")
+                    End If
+                    dTable = Nothing
                 End If
-                dTable = Nothing
-            End If
-        End With
+            End With
+
+        Catch ex As Exception
+            Throw
+        End Try
     End Function
 
 
