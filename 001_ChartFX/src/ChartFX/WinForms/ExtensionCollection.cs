@@ -16,9 +16,9 @@ using System.Globalization;
     internal sealed class GalleryEntry {
       internal IGalleryType GalleryType;
       internal int Index;
-      public GalleryEntry(IGalleryType A_0, int A_1) {
-        GalleryType = A_0;
-        Index = A_1;
+      public GalleryEntry(IGalleryType galleryType, int index) {
+        GalleryType = galleryType;
+        Index = index;
       }
     }
     #endregion
@@ -31,34 +31,34 @@ using System.Globalization;
       typeLists = new System.Collections.ArrayList[extensionTypes.Length];
       typeLists[0] = new ArrayList();
     }
-    internal ExtensionCollection(Chart A_0) : this() {
-      chart = A_0;
+    internal ExtensionCollection(Chart owner) : this() {
+      chart = owner;
     }
     #endregion
 
     #region serialize
 
     /// <summary>
-    /// A_0 true writes Count and then Item0, Item1 and so on. On load, Count is read first and each
+    /// saving true writes Count and then Item0, Item1 and so on. On load, Count is read first and each
     /// item is merged through ReplaceInTypeLists.
     /// </summary>
-    void IPersistable.Serialize(bool A_0, IPersistBase A_1) {
+    void IPersistable.Serialize(bool saving, IPersistBase ps) {
       int count = 0;
-      CultureInfo culture = A_1.Culture;
-      if (A_0) {
+      CultureInfo culture = ps.Culture;
+      if (saving) {
         count = MainList.Count;
-        A_1.Serialize("Count", ref count, 0);
-        int num = 0;
-        foreach (object obj in MainList) {
-          A_1.Serialize("Item" + num.ToString(culture), obj, (string) null, ObjFlags.HidePublic);
-          num++;
+        ps.Serialize("Count", ref count, 0);
+        int index = 0;
+        foreach (object item in MainList) {
+          ps.Serialize("Item" + index.ToString(culture), item, (string) null, ObjFlags.HidePublic);
+          index++;
         }
       }
       else {
-        A_1.Serialize("Count", ref count, 0);
-        for (int num = 0; num < count; num++) {
-          object obj = A_1.Serialize("Item" + num.ToString(culture), (object) null, (string) null, ObjFlags.HidePublic);
-          ReplaceInTypeLists(obj);
+        ps.Serialize("Count", ref count, 0);
+        for (int index = 0; index < count; index++) {
+          object item = ps.Serialize("Item" + index.ToString(culture), (object) null, (string) null, ObjFlags.HidePublic);
+          ReplaceInTypeLists(item);
         }
       }
     }
@@ -66,46 +66,46 @@ using System.Globalization;
 
     #region private
 
-    private void RemoveFromTypeLists(object A_0) {
-      for (int n1 = 0; n1 < extensionTypes.Length; n1++) {
-        if (extensionTypes [n1].IsInstanceOfType (A_0) && typeLists [n1] != null)
-          typeLists [n1].Remove (A_0);
+    private void RemoveFromTypeLists(object item) {
+      for (int slot = 0; slot < extensionTypes.Length; slot++) {
+        if (extensionTypes [slot].IsInstanceOfType (item) && typeLists [slot] != null)
+          typeLists [slot].Remove (item);
       }
     }
-    private void ReplaceInTypeLists(object A_0) {
+    private void ReplaceInTypeLists(object loaded) {
       bool found = false;
-      for (int n1 = 0, n2; n1 < extensionTypes.Length; n1++) {
-        if (!extensionTypes [n1].IsInstanceOfType (A_0))
+      for (int slot = 0, i; slot < extensionTypes.Length; slot++) {
+        if (!extensionTypes [slot].IsInstanceOfType (loaded))
           continue;
-        ArrayList arrayList = typeLists [n1];
-        if (arrayList == null)
+        ArrayList typeList = typeLists [slot];
+        if (typeList == null)
           continue;
-        n2 = 0;
-        while (n2 < arrayList.Count) {
+        i = 0;
+        while (i < typeList.Count) {
           // A loaded object replaces any listed item whose type it is an instance of, including a
           // base type, and it replaces every such item.
-          if (arrayList [n2] != null && arrayList [n2].GetType().IsInstanceOfType (A_0)) {
-            arrayList [n2] = A_0;
+          if (typeList [i] != null && typeList [i].GetType().IsInstanceOfType (loaded)) {
+            typeList [i] = loaded;
             found = true;
           }
-          n2++;
+          i++;
         }
       }
       // Nothing matched, so the object is added without a container and is not attached to the
       // chart here.
       if (!found)
-        AddObjectToContainer ((IContainerX) null, A_0);
+        AddObjectToContainer ((IContainerX) null, loaded);
     }
-    private void UnregisterGallery(object A_0) {
-      IGalleryType igt = A_0 as IGalleryType;
-      int n = 0, index;
+    private void UnregisterGallery(object item) {
+      IGalleryType igt = item as IGalleryType;
+      int key = 0, index;
       if (igt != null) {
-        n = FindGalleryIndex (igt, out index);
+        key = FindGalleryIndex (igt, out index);
         if (galleries != null)
-          galleries.Remove (n);
+          galleries.Remove (key);
       }
       if (chart != null)
-        ChartCommandRenderer.a (chart, n);
+        ChartCommandRenderer.a (chart, key);
     }
     #endregion
 
@@ -119,33 +119,33 @@ using System.Globalization;
 
     #region internal
 
-    internal int AddAndGetIndex(object A_0) {
-      return AddObjectToContainer ((IContainerX) chart, A_0);
+    internal int AddAndGetIndex(object item) {
+      return AddObjectToContainer ((IContainerX) chart, item);
     }
-    internal void ClearLists(bool A_0) {
+    internal void ClearLists(bool detach) {
       // AttachToChart(null) clears the chart field. The saved value is restored below, so a
       // cleared collection stays bound to its chart.
       Chart savedChart = chart;
-      if (A_0) {
+      if (detach) {
         // Only one gallery type can be the active one, so the loop stops after the first reset.
-        foreach (object obj in this.MainList)
-          if (ResetGalleryAttributes (obj, chart))
+        foreach (object item in this.MainList)
+          if (ResetGalleryAttributes (item, chart))
             break;
 
         AttachToChart ((Chart) null);
       }
 
-      for (int n1 = 1; n1 < typeLists.Length; n1++)
-        if (typeLists[n1] != null) {
-          typeLists[n1].Clear();
-          typeLists[n1] = null;
+      for (int slot = 1; slot < typeLists.Length; slot++)
+        if (typeLists[slot] != null) {
+          typeLists[slot].Clear();
+          typeLists[slot] = null;
         }
 
       // Slot 0 is cleared but kept, because MainList is read everywhere without a null check. The
       // other slots are set to null, so InvokeExtensionMethod returns false for them until an item
       // of that kind is added again.
       typeLists[0].Clear();
-      if (A_0) {
+      if (detach) {
         chart = savedChart;
         RefreshSeriesFlag();
       }
@@ -155,17 +155,17 @@ using System.Globalization;
       get {return typeLists[0];}
     }
     /// <summary>
-    /// With no entry for the key, A_1 is set to 0 and null is returned.
+    /// With no entry for the key, index is set to 0 and null is returned.
     /// </summary>
-    internal IGalleryType FindGalleryType(int A_0, out int A_1) {
+    internal IGalleryType FindGalleryType(int key, out int index) {
       if (galleries != null) {
-        GalleryEntry obj = (GalleryEntry) galleries [A_0];
-        if (obj != null) {
-          A_1 = obj.Index;
-          return obj.GalleryType;
+        GalleryEntry entry = (GalleryEntry) galleries [key];
+        if (entry != null) {
+          index = entry.Index;
+          return entry.GalleryType;
         }
       }
-      A_1 = 0;
+      index = 0;
       return null;
     }
 
@@ -173,31 +173,31 @@ using System.Globalization;
     /// The built-in gallery a gallery object draws; 0 for an object of an extension, which
     /// FindGalleryIndex looks up instead.
     /// </summary>
-    internal Gallery d(IGalleryType A_0) {
-      if (A_0 is Galleries.Line) return Gallery.Lines;
-      if (A_0 is Galleries.Bar) return Gallery.Bar;
-      if (A_0 is Galleries.Area) return Gallery.Area;
-      if (A_0 is Galleries.Scatter) return Gallery.Scatter;
-      if (A_0 is Galleries.Pie) return Gallery.Pie;
-      if (A_0 is Galleries.Curve) return Gallery.Curve;
-      if (A_0 is Galleries.Pareto) return Gallery.Pareto;
-      if (A_0 is Galleries.HighLow) return Gallery.HighLowClose;
-      if (A_0 is Galleries.Surface) return Gallery.Surface;
-      if (A_0 is Galleries.Radar) return Gallery.Radar;
-      if (A_0 is Galleries.Pyramid) return Gallery.Pyramid;
-      if (A_0 is Galleries.Bubble) return Gallery.Bubble;
+    internal Gallery d(IGalleryType galleryType) {
+      if (galleryType is Galleries.Line) return Gallery.Lines;
+      if (galleryType is Galleries.Bar) return Gallery.Bar;
+      if (galleryType is Galleries.Area) return Gallery.Area;
+      if (galleryType is Galleries.Scatter) return Gallery.Scatter;
+      if (galleryType is Galleries.Pie) return Gallery.Pie;
+      if (galleryType is Galleries.Curve) return Gallery.Curve;
+      if (galleryType is Galleries.Pareto) return Gallery.Pareto;
+      if (galleryType is Galleries.HighLow) return Gallery.HighLowClose;
+      if (galleryType is Galleries.Surface) return Gallery.Surface;
+      if (galleryType is Galleries.Radar) return Gallery.Radar;
+      if (galleryType is Galleries.Pyramid) return Gallery.Pyramid;
+      if (galleryType is Galleries.Bubble) return Gallery.Bubble;
       return (Gallery)0;
     }
 
-    internal int FindGalleryIndex(IGalleryType A_0, out int A_1) {
+    internal int FindGalleryIndex(IGalleryType galleryType, out int index) {
       if (galleries != null)
         foreach (DictionaryEntry entry in galleries)
-          if (((GalleryEntry) entry.Value).GalleryType == A_0) {
-            A_1 = ((GalleryEntry) entry.Value).Index;
+          if (((GalleryEntry) entry.Value).GalleryType == galleryType) {
+            index = ((GalleryEntry) entry.Value).Index;
             return (int) entry.Key;
           }
 
-      A_1 = 0;
+      index = 0;
       return 29482;
     }
 
@@ -205,24 +205,24 @@ using System.Globalization;
     /// The return value is the first gallery key of a replaced gallery type and 0 in every other
     /// case.
     /// </summary>
-    internal int AddObjectToContainer(IContainerX A_0, object A_1) {
+    internal int AddObjectToContainer(IContainerX container, object item) {
       if (chart != null)
-        AmbientUtils.SetAmbient (A_1, chart);
+        AmbientUtils.SetAmbient (item, chart);
 
-      IGalleryType gt = A_1 as IGalleryType;
-      IExtensionX ext = A_1 as IExtensionX;
+      IGalleryType gt = item as IGalleryType;
+      IExtensionX ext = item as IExtensionX;
 
       if (gt != null) {
         ArrayList list = MainList;
-        for (int n1 = 0; n1 < list.Count; n1++) {
-          object existing = list [n1];
+        for (int i = 0; i < list.Count; i++) {
+          object existing = list [i];
           // Only an exact type match counts as a replacement. A subclass of an existing gallery
           // type is added as a new item.
-          if (existing.GetType() != A_1.GetType())
+          if (existing.GetType() != item.GetType())
             continue;
 
-          if (A_1 != existing)
-            list [n1] = A_1;
+          if (item != existing)
+            list [i] = item;
 
           if (galleries == null)
             return 0;
@@ -233,8 +233,8 @@ using System.Globalization;
           // entries is repointed to the new instance, so for first 40 and NumTypes 3, keys 40, 41
           // and 42 are rewritten.
           int attr = (int) (gt.GetAttr (0, GalleryAttribute.NumTypes, 0, null));
-          for (int n5 = 0; n5 < attr; n5++) {
-            GalleryEntry entry = (GalleryEntry) galleries [first + n5];
+          for (int k = 0; k < attr; k++) {
+            GalleryEntry entry = (GalleryEntry) galleries [first + k];
             entry.GalleryType = gt;
           }
           return first;
@@ -252,19 +252,19 @@ using System.Globalization;
       if (ext != null) {
         ChartCommandRenderer.a();
 
-        for (int n1 = 0; n1 < extensionTypes.Length; n1++) {
-          if (!extensionTypes [n1].IsInstanceOfType (ext))
+        for (int i = 0; i < extensionTypes.Length; i++) {
+          if (!extensionTypes [i].IsInstanceOfType (ext))
             continue;
-          ArrayList arrayList = typeLists [n1];
-          if (arrayList == null) {
-            arrayList = new ArrayList();
-            typeLists [n1] = arrayList;
+          ArrayList typeList = typeLists [i];
+          if (typeList == null) {
+            typeList = new ArrayList();
+            typeLists [i] = typeList;
           }
-          arrayList.Add (ext);
+          typeList.Add (ext);
         }
 
-        if (A_0 != null) {
-          ext.Attach (A_0);
+        if (container != null) {
+          ext.Attach (container);
           UpdateSeriesFlag (ext);
 
           if (chart.ShouldSerializeCommands()) {
@@ -287,17 +287,17 @@ using System.Globalization;
       return 0;
     }
 
-    internal void RegisterGallery(int A_0, IGalleryType A_1, int A_2) {
+    internal void RegisterGallery(int key, IGalleryType galleryType, int index) {
       if (galleries == null)
         galleries = new Hashtable();
-      galleries [A_0] = new GalleryEntry (A_1, A_2);
+      galleries [key] = new GalleryEntry (galleryType, index);
     }
 
-    static private bool SkipsSeriesSerialization (IExtensionX A_0) {
-      return ((A_0.ExtensionInfo.Flags & ExtensionInfo.Flag.NoDesignTimeSerializeSeries) != 0);
+    static private bool SkipsSeriesSerialization (IExtensionX extension) {
+      return ((extension.ExtensionInfo.Flags & ExtensionInfo.Flag.NoDesignTimeSerializeSeries) != 0);
     }
-    private void UpdateSeriesFlag(IExtensionX A_0)      {
-      if (SkipsSeriesSerialization (A_0))
+    private void UpdateSeriesFlag(IExtensionX extension)      {
+      if (SkipsSeriesSerialization (extension))
         chart.InternalFlag |= ChartFlags.q;
     }
     private void RefreshSeriesFlag() {
@@ -323,29 +323,29 @@ using System.Globalization;
     /// bool. The first extension that returns true stops the loop, so list order decides which
     /// extension handles the call.
     /// </summary>
-    internal bool InvokeExtensionMethod(ExtensionKind A_0, Enum A_1, params object[] A_2) {
-      string method = A_1.ToString();
-      int num = (int)A_0;
-      if (num >= this.typeLists.Length || this.typeLists[num] == null) {
+    internal bool InvokeExtensionMethod(ExtensionKind kind, Enum methodName, params object[] args) {
+      string method = methodName.ToString();
+      int slot = (int)kind;
+      if (slot >= this.typeLists.Length || this.typeLists[slot] == null) {
         return false;
       }
-      bool flag = false;
-      System.Collections.IEnumerator enumerator = this.typeLists[num].GetEnumerator();
+      bool handled = false;
+      System.Collections.IEnumerator enumerator = this.typeLists[slot].GetEnumerator();
       while (enumerator.MoveNext()) {
-        object obj = enumerator.Current;
-        MethodInfo methodInfo = extensionTypes[num].GetMethod(method);
+        object item = enumerator.Current;
+        MethodInfo methodInfo = extensionTypes[slot].GetMethod(method);
         if (methodInfo != null) {
-          flag = (bool)methodInfo.Invoke(obj, BindingFlags.Default, null, A_2, CultureInfo.InvariantCulture);
-          if (flag) {
+          handled = (bool)methodInfo.Invoke(item, BindingFlags.Default, null, args, CultureInfo.InvariantCulture);
+          if (handled) {
             break;
           }
         }
       }
-      return flag;
+      return handled;
     }
 
-    internal void InitializeAllCommands(CommandCollection A_0) {
-      ICommandCollection ac = (ICommandCollection)A_0;
+    internal void InitializeAllCommands(CommandCollection commands) {
+      ICommandCollection ac = (ICommandCollection)commands;
       bool ignoreDirty = ac.IgnoreDirty;
       ac.IgnoreDirty = true;
 
@@ -354,24 +354,24 @@ using System.Globalization;
         object obj = enumerator.Current;
         IExtensionX ext = obj as IExtensionX;
         if (ext != null) {
-          ext.InitializeCommands(A_0);
+          ext.InitializeCommands(commands);
         }
       }
 
       ac.IgnoreDirty = ignoreDirty;
     }
 
-    internal void AttachToChart(Chart A_0) {
+    internal void AttachToChart(Chart newChart) {
       IExtensionX ext;
-      if (A_0 != null) {
-        chart = A_0;
+      if (newChart != null) {
+        chart = newChart;
         if (chart.ShouldSerializeCommands())
           ((ICommandCollection) chart.Commands).ResetReserved();
 
-        foreach (object o1 in MainList) {
-          if ((ext = o1 as IExtensionX) != null) {
-            AmbientUtils.SetAmbient (o1, A_0);
-            ext.Attach (A_0);
+        foreach (object item in MainList) {
+          if ((ext = item as IExtensionX) != null) {
+            AmbientUtils.SetAmbient (item, newChart);
+            ext.Attach (newChart);
             UpdateSeriesFlag (ext);
           }
         }
@@ -379,10 +379,10 @@ using System.Globalization;
         if (chart.ShouldSerializeCommands())
           InitializeAllCommands (chart.Commands);
 
-        foreach (object o1 in MainList) {
-          IGalleryType igt = o1 as IGalleryType;
+        foreach (object item in MainList) {
+          IGalleryType igt = item as IGalleryType;
           if (igt != null)
-            ChartCommandRenderer.a (A_0, igt);
+            ChartCommandRenderer.a (newChart, igt);
         }
       }
       else {
@@ -396,8 +396,8 @@ using System.Globalization;
         }
 
         // Extensions are detached in reverse of the order they were attached.
-        for (int n1 = this.MainList.Count-1; 0<=n1; n1--)
-          if ((ext = (this.MainList [n1] as IExtensionX)) != null)
+        for (int i = this.MainList.Count-1; 0<=i; i--)
+          if ((ext = (this.MainList [i] as IExtensionX)) != null)
             ext.Attach (null);
 
         // Recomputed from the items that remain after detaching.
@@ -410,10 +410,10 @@ using System.Globalization;
     /// When the gallery type being removed is the one active on the chart, all series are switched
     /// to Lines. The return value tells the caller a reset happened.
     /// </summary>
-    private static bool ResetGalleryAttributes(object A_0, Chart A_1) {
-      IGalleryTypeEx igt = A_0 as IGalleryTypeEx;
-      if (igt != null && A_1 != null) {
-        GlobalAttributes all = A_1.AllSeries;
+    private static bool ResetGalleryAttributes(object item, Chart chart) {
+      IGalleryTypeEx igt = item as IGalleryTypeEx;
+      if (igt != null && chart != null) {
+        GlobalAttributes all = chart.AllSeries;
         if (all.GalleryTypeEx == igt) {
           Gallery l = Gallery.Lines;
           all.ActivateGallery (l, (int) l, all.GetGalleryTypeAt (l), null, false);
@@ -423,18 +423,18 @@ using System.Globalization;
       return false;
     }
 
-    internal void OnCreateObject(object A_0, EventArgs A_1) {
-      CreateSerializedObjectEventArgs args = (CreateSerializedObjectEventArgs) A_1;
+    internal void OnCreateObject(object sender, EventArgs e) {
+      CreateSerializedObjectEventArgs args = (CreateSerializedObjectEventArgs) e;
       // An existing component whose type name matches is handed back, so loading fills that
       // instance instead of creating a second one.
-      foreach (object obj in MainList)
-        if (obj is IComponent)
-          if (obj.GetType().ToString() == args.Type.ToString()) {
-            args.Object = obj;
+      foreach (object item in MainList)
+        if (item is IComponent)
+          if (item.GetType().ToString() == args.Type.ToString()) {
+            args.Object = item;
             return;
           }
       if (createObjectHandler != null)
-        createObjectHandler (A_0, A_1);
+        createObjectHandler (sender, e);
     }
     #endregion
 
