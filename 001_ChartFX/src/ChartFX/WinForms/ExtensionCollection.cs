@@ -50,14 +50,14 @@ using System.Globalization;
         ps.Serialize("Count", ref count, 0);
         int index = 0;
         foreach (object item in MainList) {
-          ps.Serialize("Item" + index.ToString(culture), item, (string) null, ObjFlags.HidePublic);
+          ps.Serialize("Item" + index.ToString(culture), item, null, ObjFlags.HidePublic);
           index++;
         }
       }
       else {
         ps.Serialize("Count", ref count, 0);
         for (int index = 0; index < count; index++) {
-          object item = ps.Serialize("Item" + index.ToString(culture), (object) null, (string) null, ObjFlags.HidePublic);
+          object item = ps.Serialize("Item" + index.ToString(culture), null, null, ObjFlags.HidePublic);
           ReplaceInTypeLists(item);
         }
       }
@@ -94,7 +94,7 @@ using System.Globalization;
       // Nothing matched, so the object is added without a container and is not attached to the
       // chart here.
       if (!found)
-        AddObjectToContainer ((IContainerX) null, loaded);
+        AddObjectToContainer (null, loaded);
     }
     private void UnregisterGallery(object item) {
       IGalleryType igt = item as IGalleryType;
@@ -132,7 +132,7 @@ using System.Globalization;
           if (ResetGalleryAttributes (item, chart))
             break;
 
-        AttachToChart ((Chart) null);
+        AttachToChart (null);
       }
 
       for (int slot = 1; slot < typeLists.Length; slot++)
