@@ -15,72 +15,72 @@ namespace ChartFX.WinForms
 		private string labelFormat;
 		private string yearFormat;
 
-		public DateAxisScale(Axis A_0, IDataArray A_1, int A_2) : base(A_0, A_1, A_2)
+		public DateAxisScale(Axis axis, IDataArray dataArray, int dataCount) : base(axis, dataArray, dataCount)
 		{
 		}
 
-		public void ResetRange(ref double A_0, ref double A_1)
+		public void ResetRange(ref double min, ref double max)
 		{
 		}
 
-		public void ComputeDateStep(double A_0, ref double A_1, ref double A_2)
+		public void ComputeDateStep(double range, ref double step, ref double minorStep)
 		{
 			// Over a year the step is rounded up to whole 365-day years, and the minor step is a
 			// tenth of that, rounded up to a whole year. For example, 800 gives yr 3, a step of
 			// 1095 and a minor step of 365.
-			if (A_1 > 365.0)
+			if (step > 365.0)
 			{
-				double yr = Math.Ceiling(A_1 / 365.0);
-				A_1 = yr * 365.0;
-				A_2 = Math.Ceiling(yr / 10.0) * 365.0;
+				double yr = Math.Ceiling(step / 365.0);
+				step = yr * 365.0;
+				minorStep = Math.Ceiling(yr / 10.0) * 365.0;
 				return;
 			}
-			double num = 0.0;
-			double num2 = 0.0;
+			double tableStep = 0.0;
+			double tableMinorStep = 0.0;
 			AxisFormat axisFormat = ScaleAxis.LabelsFormat.Format;
 			// The table is searched only for time formats or steps of at least 1. Otherwise the
-			// step is forced to 1, and since num stays 0 the minor step equals the step.
-			if (axisFormat == AxisFormat.Time || axisFormat == AxisFormat.DateTime || !(A_1 < 1.0))
+			// step is forced to 1, and since tableStep stays 0 the minor step equals the step.
+			if (axisFormat == AxisFormat.Time || axisFormat == AxisFormat.DateTime || !(step < 1.0))
 			{
-				int num3 = DateAxisScale.StepTable.Length;
+				int tableLength = DateAxisScale.StepTable.Length;
 				// StepTable is read as rows of three: threshold, major step, minor step.
-				// Thresholds descend, so the first row below A_1 wins. If no row matches, num
-				// stays 0 and A_1 is kept.
-				for (int i = 0; i < num3; i += 3)
+				// Thresholds descend, so the first row below step wins. If no row matches, tableStep
+				// stays 0 and step is kept.
+				for (int i = 0; i < tableLength; i += 3)
 				{
-					if (A_1 > DateAxisScale.StepTable[i])
+					if (step > DateAxisScale.StepTable[i])
 					{
-						num = DateAxisScale.StepTable[i + 1];
-						num2 = DateAxisScale.StepTable[i + 2];
+						tableStep = DateAxisScale.StepTable[i + 1];
+						tableMinorStep = DateAxisScale.StepTable[i + 2];
 						break;
 					}
 				}
 			}
 			else
 			{
-				A_1 = 1.0;
+				step = 1.0;
 			}
-			if (num == 0.0)
+			if (tableStep == 0.0)
 			{
-				A_2 = A_1;
+				minorStep = step;
 				return;
 			}
-			A_1 = num;
+			step = tableStep;
 			// Without AutoMinorStep the minor step is 0.
 			if ((ScaleAxis.Style & AxisStyles.AutoMinorStep) == AxisStyles.None)
 			{
-				A_2 = 0.0;
+				minorStep = 0.0;
 				return;
 			}
-			A_2 = num2;
+			minorStep = tableMinorStep;
 		}
 
-		public double ComputeNextDate(double A_0, double A_1, double A_2, ref bool A_3)
+		public double ComputeNextDate(double value, double offset, double step, ref bool isLabel)
 		{
 			bool singleUnit = false;
 			this.Initialize();
-			this.Step = Math.Abs(A_2);
-			A_0 = base.SeekStart(A_0, A_1);
+			this.Step = Math.Abs(step);
+			value = base.SeekStart(value, offset);
 			this.monthly = (this.yearly = (this.halfMonthly = (this.weekly = (this.alignToMonthEnd = (this.quarterly = false)))));
 			this.lastYear = -1;
 			// Steps of 365 to 729 count as a single year. Exact multiples of 30 count as months,
@@ -92,18 +92,18 @@ namespace ChartFX.WinForms
 			}
 			else
 			{
-				int num = (int)this.Step / 30;
-				if (num * 30 == this.Step)
+				int months = (int)this.Step / 30;
+				if (months * 30 == this.Step)
 				{
 					this.monthly = true;
-					if (num == 3)
+					if (months == 3)
 					{
 						this.quarterly = true;
 						singleUnit = true;
 					}
 					else
 					{
-						singleUnit = (num == 1);
+						singleUnit = (months == 1);
 					}
 				}
 				else if (this.Step == 15.0)
@@ -125,19 +125,19 @@ namespace ChartFX.WinForms
 			}
 			if ((ScaleAxis.Style & AxisStyles.AutoCenter) != AxisStyles.None && singleUnit)
 			{
-				A_3 = true;
+				isLabel = true;
 			}
 			this.alignToMonthEnd = true;
-			if (A_3)
+			if (isLabel)
 			{
 				this.labelFormat = ScaleAxis.LabelsFormat.CustomFormat;
 				this.yearFormat = null;
 				if (!string.IsNullOrEmpty(this.labelFormat))
 				{
 					// The custom format is split on ';' as 0 other, 1 month, 2 year suffix, 3
-					// quarter, 4 year. Split always returns at least one element, so array[0]
+					// quarter, 4 year. Split always returns at least one element, so formats[0]
 					// exists.
-					string[] array = this.labelFormat.Split(new char[]
+					string[] formats = this.labelFormat.Split(new char[]
 					{
 						';'
 					});
@@ -145,21 +145,21 @@ namespace ChartFX.WinForms
 					{
 						if (this.quarterly)
 						{
-							this.labelFormat = ((array.Length >= 4) ? array[3] : null);
+							this.labelFormat = ((formats.Length >= 4) ? formats[3] : null);
 						}
 						else
 						{
-							this.labelFormat = ((array.Length >= 2) ? array[1] : null);
+							this.labelFormat = ((formats.Length >= 2) ? formats[1] : null);
 						}
-						this.yearFormat = ((array.Length >= 3) ? array[2] : null);
+						this.yearFormat = ((formats.Length >= 3) ? formats[2] : null);
 					}
 					else if (this.yearly)
 					{
-						this.labelFormat = ((array.Length >= 5) ? array[4] : null);
+						this.labelFormat = ((formats.Length >= 5) ? formats[4] : null);
 					}
 					else
 					{
-						this.labelFormat = array[0];
+						this.labelFormat = formats[0];
 					}
 				}
 				if (this.yearFormat == null)
@@ -189,22 +189,22 @@ namespace ChartFX.WinForms
 					}
 				}
 			}
-			DateTime dateTime = ChartUtilities.a(A_0);
+			DateTime dateTime = ChartUtilities.a(value);
 			if (this.monthly)
 			{
 				if (this.quarterly)
 				{
 					// This moves to the last day of the quarter's end month. For example, month 5
 					// gives (5+2)/3*3 = 6, so June 30.
-					int num = (dateTime.Month + 2) / 3 * 3;
-					dateTime = new DateTime(dateTime.Year, num, DateTime.DaysInMonth(dateTime.Year, num));
+					int quarterEndMonth = (dateTime.Month + 2) / 3 * 3;
+					dateTime = new DateTime(dateTime.Year, quarterEndMonth, DateTime.DaysInMonth(dateTime.Year, quarterEndMonth));
 				}
 				else
 				{
-					int num = DateTime.DaysInMonth(dateTime.Year, dateTime.Month);
-					if (dateTime.Day != num)
+					int daysInMonth = DateTime.DaysInMonth(dateTime.Year, dateTime.Month);
+					if (dateTime.Day != daysInMonth)
 					{
-						dateTime = new DateTime(dateTime.Year, dateTime.Month, num);
+						dateTime = new DateTime(dateTime.Year, dateTime.Month, daysInMonth);
 					}
 				}
 			}
@@ -232,32 +232,32 @@ namespace ChartFX.WinForms
 			else
 			{
 				// This rounds up to the next whole multiple of Step.
-				dateTime = ChartUtilities.a(Math.Ceiling(A_0 / this.Step) * this.Step);
+				dateTime = ChartUtilities.a(Math.Ceiling(value / this.Step) * this.Step);
 			}
-			double num2 = ChartUtilities.a(dateTime);
-			return this.NextSample(true, num2 - A_0, ref num2);
+			double first = ChartUtilities.a(dateTime);
+			return this.NextSample(true, first - value, ref first);
 		}
 
-		public double ComputeBounds(double A_0, double A_1, out bool A_2, out bool A_3, ref double A_4)
+		public double ComputeBounds(double value, double offset, out bool fromData, out bool showLabel, ref double previous)
 		{
-			A_3 = true;
-			A_2 = this.HasData();
-			if (!(A_0 >= A_1))
+			showLabel = true;
+			fromData = this.HasData();
+			if (!(value >= offset))
 			{
-				A_0 = this.ResolveValue(A_0);
-				double num = this.AdvanceValue(A_0);
-				return this.NextSample(false, num - A_0, ref A_4);
+				value = this.ResolveValue(value);
+				double next = this.AdvanceValue(value);
+				return this.NextSample(false, next - value, ref previous);
 			}
 			if (this.HasData())
 			{
-				A_4 = this.ResolveValue(A_0);
+				previous = this.ResolveValue(value);
 			}
 			return 1.0;
 		}
 
-		protected override double AdvanceValue(double A_0)
+		protected override double AdvanceValue(double value)
 		{
-			DateTime dateTime = ChartUtilities.a(A_0);
+			DateTime dateTime = ChartUtilities.a(value);
 			if (this.monthly)
 			{
 				// AddMonths clamps the day, so Jan 31 becomes Feb 28. Without realigning to month
@@ -265,10 +265,10 @@ namespace ChartFX.WinForms
 				dateTime = dateTime.AddMonths((int)(this.Step / 30.0));
 				if (this.alignToMonthEnd)
 				{
-					int num = DateTime.DaysInMonth(dateTime.Year, dateTime.Month);
-					if (dateTime.Day < num)
+					int daysInMonth = DateTime.DaysInMonth(dateTime.Year, dateTime.Month);
+					if (dateTime.Day < daysInMonth)
 					{
-						dateTime = dateTime.AddDays((double)(num - dateTime.Day));
+						dateTime = dateTime.AddDays((double)(daysInMonth - dateTime.Day));
 					}
 				}
 			}
@@ -278,14 +278,14 @@ namespace ChartFX.WinForms
 			}
 			else if (this.halfMonthly)
 			{
-				int num = DateTime.DaysInMonth(dateTime.Year, dateTime.Month);
+				int daysInMonth = DateTime.DaysInMonth(dateTime.Year, dateTime.Month);
 				if (dateTime.Day < 15)
 				{
 					dateTime = new DateTime(dateTime.Year, dateTime.Month, 15);
 				}
-				else if (dateTime.Day != num)
+				else if (dateTime.Day != daysInMonth)
 				{
-					dateTime = new DateTime(dateTime.Year, dateTime.Month, num);
+					dateTime = new DateTime(dateTime.Year, dateTime.Month, daysInMonth);
 				}
 				else
 				{
@@ -296,26 +296,26 @@ namespace ChartFX.WinForms
 			}
 			else
 			{
-				return A_0 + this.Step;
+				return value + this.Step;
 			}
 			return ChartUtilities.a(dateTime);
 		}
 
-		public string FormatLabel(double A_0, ValueFormat A_1)
+		public string FormatLabel(double value, ValueFormat valueFormat)
 		{
 			if (this.labelFormat == null)
 			{
-				return A_1.FormatNumber(A_0);
+				return valueFormat.FormatNumber(value);
 			}
-			DateTime d = ChartUtilities.a(A_0);
+			DateTime d = ChartUtilities.a(value);
 			int year = d.Year;
-			CultureInfo culture = A_1.Culture;
+			CultureInfo culture = valueFormat.Culture;
 			string format = this.labelFormat;
 			if (this.quarterly)
 			{
 				// Month 8 gives quarter 3.
-				int num = (d.Month - 1) / 3 + 1;
-				format = this.labelFormat.Replace("{q}", num.ToString(culture));
+				int quarter = (d.Month - 1) / 3 + 1;
+				format = this.labelFormat.Replace("{q}", quarter.ToString(culture));
 			}
 			// The year suffix is added only to the first label seen in each year. lastYear is
 			// reset in ComputeNextDate, so labels must be formatted in ascending order for this to
