@@ -193,29 +193,29 @@ namespace ChartFX.WinForms
 				{
 					return true;
 				}
-				Point point = this.GetAnchor();
+				Point thisAnchor = this.GetAnchor();
 				// A 6x6 box around each anchor stands for the data marker. A label must not cover
 				// it, even when the other label is hidden.
-				RectangleF anchorBox = new RectangleF((float)(point.X - 3), (float)(point.Y - 3), 6f, 6f);
-				Point point2 = other.GetAnchor();
-				RectangleF otherAnchorBox = new RectangleF((float)(point2.X - 3), (float)(point2.Y - 3), 6f, 6f);
+				RectangleF anchorBox = new RectangleF((float)(thisAnchor.X - 3), (float)(thisAnchor.Y - 3), 6f, 6f);
+				Point otherAnchor = other.GetAnchor();
+				RectangleF otherAnchorBox = new RectangleF((float)(otherAnchor.X - 3), (float)(otherAnchor.Y - 3), 6f, 6f);
 				return bounds.IntersectsWith(otherAnchorBox) || otherBounds.IntersectsWith(anchorBox);
 			}
 			public double CalculateOverlap(PointLabel other)
 			{
-				RectangleF rhs = this.GetBoundsF();
-				RectangleF rhs2 = other.GetBoundsF();
-				Point point = this.GetAnchor();
-				RectangleF rhs3 = new RectangleF((float)(point.X - 3), (float)(point.Y - 3), 6f, 6f);
-				Point point2 = other.GetAnchor();
-				RectangleF rhs4 = new RectangleF((float)(point2.X - 3), (float)(point2.Y - 3), 6f, 6f);
-				rhs.Intersect(rhs4);
-				rhs2.Intersect(rhs3);
-				RectangleF rectangleF = rhs;
-				rectangleF.Intersect(rhs2);
+				RectangleF bounds = this.GetBoundsF();
+				RectangleF otherBounds = other.GetBoundsF();
+				Point thisAnchor = this.GetAnchor();
+				RectangleF anchorBox = new RectangleF((float)(thisAnchor.X - 3), (float)(thisAnchor.Y - 3), 6f, 6f);
+				Point otherAnchor = other.GetAnchor();
+				RectangleF otherAnchorBox = new RectangleF((float)(otherAnchor.X - 3), (float)(otherAnchor.Y - 3), 6f, 6f);
+				bounds.Intersect(otherAnchorBox);
+				otherBounds.Intersect(anchorBox);
+				RectangleF common = bounds;
+				common.Intersect(otherBounds);
 				// The area of both label-to-anchor intersections plus their common part; this is
 				// zero when neither label covers the other's 6x6 anchor box.
-				return (double)(rectangleF.Width * rectangleF.Height) + (double)(rhs.Width * rhs.Height) + (double)(rhs2.Width * rhs2.Height);
+				return (double)(common.Width * common.Height) + (double)(bounds.Width * bounds.Height) + (double)(otherBounds.Width * otherBounds.Height);
 			}
 			public PlacementIndex GetPlacementIndex()
 			{
@@ -274,63 +274,63 @@ namespace ChartFX.WinForms
 			}
 			public bool AssignDirection(PointLabel other)
 			{
-				Point point = this.GetAnchor();
-				Point point2 = other.GetAnchor();
+				Point thisAnchor = this.GetAnchor();
+				Point otherAnchor = other.GetAnchor();
 				// The Y difference is negated because screen Y grows downward. For
 				// example, an other anchor at (10, -10) from (0, 0) gives 45 degrees, which marks
 				// TopRight as taken.
-				double num = Math.Atan2((double)(point.Y - point2.Y), (double)(point2.X - point.X));
-				double num2 = num * 57.295779513082323;
-				if (num2 < 0.0)
+				double radians = Math.Atan2((double)(thisAnchor.Y - otherAnchor.Y), (double)(otherAnchor.X - thisAnchor.X));
+				double degrees = radians * 57.295779513082323;
+				if (degrees < 0.0)
 				{
-					num2 += 360.0;
+					degrees += 360.0;
 				}
-				if (num2 < 22.5)
+				if (degrees < 22.5)
 				{
-					num2 = 0.0;
+					degrees = 0.0;
 					this.sides |= LabelSides.Right;
 				}
-				else if (num2 < 67.5)
+				else if (degrees < 67.5)
 				{
-					num2 = 45.0;
+					degrees = 45.0;
 					this.sides |= LabelSides.TopRight;
 				}
-				else if (num2 < 112.5)
+				else if (degrees < 112.5)
 				{
-					num2 = 90.0;
+					degrees = 90.0;
 					this.sides |= LabelSides.Top;
 				}
-				else if (num2 < 157.5)
+				else if (degrees < 157.5)
 				{
 					// Rules lists Top, Bottom, Right, Left, TopLeft, TopRight, BottomLeft,
 					// BottomRight in that order, so an index into Rules and a PlacementIndex value
 					// mean the same placement; reordering either breaks that match.
-					num2 = 135.0;
+					degrees = 135.0;
 					this.sides |= LabelSides.TopLeft;
 				}
-				else if (num2 < 202.5)
+				else if (degrees < 202.5)
 				{
-					num2 = 180.0;
+					degrees = 180.0;
 					this.sides |= LabelSides.Left;
 				}
-				else if (num2 < 247.5)
+				else if (degrees < 247.5)
 				{
-					num2 = 225.0;
+					degrees = 225.0;
 					this.sides |= LabelSides.BottomLeft;
 				}
-				else if (num2 < 292.5)
+				else if (degrees < 292.5)
 				{
-					num2 = 270.0;
+					degrees = 270.0;
 					this.sides |= LabelSides.Bottom;
 				}
-				else if (num2 < 337.5)
+				else if (degrees < 337.5)
 				{
-					num2 = 315.0;
+					degrees = 315.0;
 					this.sides |= LabelSides.BottomRight;
 				}
 				else
 				{
-					num2 = 0.0;
+					degrees = 0.0;
 					this.sides |= LabelSides.Right;
 				}
 				// The side in use is also marked as taken. Once all eight bits are set (All =
@@ -420,17 +420,17 @@ namespace ChartFX.WinForms
 		private bool cache;
 		private int labelIndex;
 		private bool savedAutoArrange;
-		void IRequiresAmbient.SetAmbient(IAmbient A_0)
+		void IRequiresAmbient.SetAmbient(IAmbient ambient)
 		{
-			this.ambient = A_0;
+			this.ambient = ambient;
 		}
-		void IPersistable.Serialize(bool A_0, IPersistBase A_1)
+		void IPersistable.Serialize(bool saving, IPersistBase ps)
 		{
-			A_1.Serialize("Cache", ref this.cache, true);
-			A_1.Serialize("Enabled", ref this.enabled, false);
-			A_1.Serialize("AutoArrange", ref this.autoArrange, false);
-			A_1.Serialize("MaximumCollisions", ref this.maximumCollisions, 0.5);
-			A_1.Serialize("MaximumTime", ref this.maximumTime, 50);
+			ps.Serialize("Cache", ref this.cache, true);
+			ps.Serialize("Enabled", ref this.enabled, false);
+			ps.Serialize("AutoArrange", ref this.autoArrange, false);
+			ps.Serialize("MaximumCollisions", ref this.maximumCollisions, 0.5);
+			ps.Serialize("MaximumTime", ref this.maximumTime, 50);
 		}
 		internal void Reset()
 		{
