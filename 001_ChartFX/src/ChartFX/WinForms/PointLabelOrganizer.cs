@@ -117,7 +117,7 @@ namespace ChartFX.WinForms
 			{
 				double angle = PointLabel.Rules[this.placement].Angle;
 				LabelSides side = PointLabel.Rules[this.placement].Sides;
-				double radians = angle / 180.0 * 3.1415926535897931;
+				double radians = angle / 180.0 * Math.PI;
 				int dx = (int)(Math.Cos(radians) * this.offset);
 				int dy = (int)(Math.Sin(radians) * this.offset);
 				float x = (float)this.anchor.X;
@@ -429,8 +429,8 @@ namespace ChartFX.WinForms
 			ps.Serialize("Cache", ref this.cache, true);
 			ps.Serialize("Enabled", ref this.enabled, false);
 			ps.Serialize("AutoArrange", ref this.autoArrange, false);
-			ps.Serialize("MaximumCollisions", ref this.maximumCollisions, 0.5);
-			ps.Serialize("MaximumTime", ref this.maximumTime, 50);
+			ps.Serialize("MaximumCollisions", ref this.maximumCollisions, DefaultMaximumCollisions);
+			ps.Serialize("MaximumTime", ref this.maximumTime, DefaultMaximumTime);
 		}
 		internal void Reset()
 		{
@@ -776,7 +776,7 @@ namespace ChartFX.WinForms
 				this.Repaint();
 			}
 		}
-		[SfxDescription("PointLabelOrganizer.MaximumTime"), NotifyParentProperty(true), DefaultValue(50)]
+		[SfxDescription("PointLabelOrganizer.MaximumTime"), NotifyParentProperty(true), DefaultValue(DefaultMaximumTime)]
 		public int MaximumTime
 		{
 			get
@@ -788,7 +788,7 @@ namespace ChartFX.WinForms
 				this.maximumTime = value;
 			}
 		}
-		[SfxDescription("PointLabelOrganizer.MaximumCollisions"), NotifyParentProperty(true), DefaultValue(0.5)]
+		[SfxDescription("PointLabelOrganizer.MaximumCollisions"), NotifyParentProperty(true), DefaultValue(DefaultMaximumCollisions)]
 		public double MaximumCollisions
 		{
 			get
@@ -854,8 +854,8 @@ namespace ChartFX.WinForms
 		}
 		public PointLabelOrganizer()
 		{
-			this.maximumTime = 50;
-			this.maximumCollisions = 0.5;
+			this.maximumTime = DefaultMaximumTime;
+			this.maximumCollisions = DefaultMaximumCollisions;
 			this.cache = true;
 		}
 	}
