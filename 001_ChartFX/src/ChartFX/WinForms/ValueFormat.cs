@@ -14,7 +14,7 @@ namespace ChartFX.WinForms
 		private AxisFormat format;
 		private string customformat;
 		private int decimals;
-		private int flag34;
+		private int sectionSeparatorIndex;
 		private AmbientCulture culture;
 		private RepaintFlags affectedmargins;
 
@@ -24,7 +24,7 @@ namespace ChartFX.WinForms
 		{
 			// Called while flags is still clear, so the generated pattern "f0" is stored.
 			this.RefreshFormat(false);
-			flag34 = -1;
+			sectionSeparatorIndex = -1;
 			culture = new AmbientCulture();
 		}
 
@@ -56,9 +56,9 @@ namespace ChartFX.WinForms
 			// persisted, otherwise an empty value is exchanged.
 			if (saving && ((this.flags & ValueFormatFlags.HasCustomFormat) == 0))
 			{
-				string text1 = null;
+				string emptyFormat = null;
 
-				pb.Serialize("CustomFormat", ref text1);
+				pb.Serialize("CustomFormat", ref emptyFormat);
 			}
 			else
 			{
@@ -67,7 +67,7 @@ namespace ChartFX.WinForms
 				if (!saving)
 				{
 					this.customformat = null;
-					this.flag34 = -1;
+					this.sectionSeparatorIndex = -1;
 					this.flags &= ~ValueFormatFlags.HasCustomFormat;
 				}
 
@@ -78,7 +78,7 @@ namespace ChartFX.WinForms
 				if (!saving && !string.IsNullOrEmpty(this.customformat))
 				{
 					this.flags |= ValueFormatFlags.HasCustomFormat;
-					this.flag34 = this.customformat.IndexOf(';');
+					this.sectionSeparatorIndex = this.customformat.IndexOf(';');
 				}
 			}
 
@@ -224,26 +224,26 @@ namespace ChartFX.WinForms
 		private double ParseNumber(string s, CultureInfo culture)
 		{
 			double divisor = 1;
-			NumberStyles styles1 = NumberStyles.AllowLeadingSign | NumberStyles.AllowTrailingSign | NumberStyles.AllowParentheses | NumberStyles.AllowDecimalPoint;
+			NumberStyles styles = NumberStyles.AllowLeadingSign | NumberStyles.AllowTrailingSign | NumberStyles.AllowParentheses | NumberStyles.AllowDecimalPoint;
 			AxisFormat format1 = this.Format;
 
 			switch (format1)
 			{
 				case AxisFormat.Number:
 					{
-						styles1 |= NumberStyles.AllowThousands;
+						styles |= NumberStyles.AllowThousands;
 						break;
 					}
 
 				case AxisFormat.Currency:
 					{
-						styles1 |= NumberStyles.AllowThousands | NumberStyles.AllowCurrencySymbol;
+						styles |= NumberStyles.AllowThousands | NumberStyles.AllowCurrencySymbol;
 						break;
 					}
 
 				case AxisFormat.Scientific:
 					{
-						styles1 |= NumberStyles.AllowExponent;
+						styles |= NumberStyles.AllowExponent;
 						break;
 					}
 
@@ -251,14 +251,14 @@ namespace ChartFX.WinForms
 					{
 						// Everything from the first '%' on is dropped, and the result is divided
 						// by 100, so "25%" parses to 0.25.
-						int num1 = s.IndexOf('%');
+						int percentIndex = s.IndexOf('%');
 
-						if (num1 >= 0)
+						if (percentIndex >= 0)
 						{
-							s = s.Substring(0, num1);
+							s = s.Substring(0, percentIndex);
 						}
 
-						styles1 |= NumberStyles.AllowTrailingWhite | NumberStyles.AllowThousands;
+						styles |= NumberStyles.AllowTrailingWhite | NumberStyles.AllowThousands;
 						divisor = 100;
 						break;
 					}
@@ -274,7 +274,7 @@ namespace ChartFX.WinForms
 					}
 			}
 
-			return double.Parse(s, styles1, culture) / divisor;
+			return double.Parse(s, styles, culture) / divisor;
 		}
 
 		/// <summary>
@@ -292,14 +292,14 @@ namespace ChartFX.WinForms
 		/// </summary>
 		internal string FormatTemporary(double d)
 		{
-			string text2 = this.customformat;
-			int num1 = this.flag34;
+			string savedFormat = this.customformat;
+			int savedSeparatorIndex = this.sectionSeparatorIndex;
 			this.customformat = this.GetFormat();
-			this.flag34 = -1;
-			string text1 = this.FormatNumber(d);
-			this.customformat = text2;
-			this.flag34 = num1;
-			return text1;
+			this.sectionSeparatorIndex = -1;
+			string result = this.FormatNumber(d);
+			this.customformat = savedFormat;
+			this.sectionSeparatorIndex = savedSeparatorIndex;
+			return result;
 		}
 
 		public override string ToString()
@@ -326,12 +326,12 @@ namespace ChartFX.WinForms
 				if (!string.IsNullOrEmpty(this.customformat))
 				{
 					this.flags |= ValueFormatFlags.HasCustomFormat;
-					this.flag34 = this.customformat.IndexOf(';');
+					this.sectionSeparatorIndex = this.customformat.IndexOf(';');
 				}
 				else
 				{
 					this.flags &= ~ValueFormatFlags.HasCustomFormat;
-					this.flag34 = -1;
+					this.sectionSeparatorIndex = -1;
 				}
 
 				this.RefreshFormat(true);
@@ -385,9 +385,9 @@ namespace ChartFX.WinForms
 			// A positive index means the custom pattern has a ';' section separator; dates use
 			// only the text before it, e.g. "d;0.00" formats dates with "d". Index 0 or -1 uses
 			// the whole pattern.
-			if (this.flag34 > 0)
+			if (this.sectionSeparatorIndex > 0)
 			{
-				return dt.ToString(this.customformat.Substring(0, this.flag34), format);
+				return dt.ToString(this.customformat.Substring(0, this.sectionSeparatorIndex), format);
 			}
 			else
 			{
