@@ -99,18 +99,18 @@ namespace ChartFX.WinForms
 				// directions must visit the items in the same order.
 				if ( ( persist.Flags & PersFlags.Flags) != 0)
 				{
-					uint num2 = (uint)this.attributes.flags;
-					num2 = ChartUtilities.SerializeFlag( persist, "Horizontal", num2, (uint)AttributesFlags.Horizontal, false, true);
-					num2 = ChartUtilities.SerializeFlag( persist, "MultipleColors", num2, (uint)AttributesFlags.EachBar, false, true);
+					uint flags = (uint)this.attributes.flags;
+					flags = ChartUtilities.SerializeFlag( persist, "Horizontal", flags, (uint)AttributesFlags.Horizontal, false, true);
+					flags = ChartUtilities.SerializeFlag( persist, "MultipleColors", flags, (uint)AttributesFlags.EachBar, false, true);
 					if ( persist.OpenElement( "Border"))
 					{
 						persist.Serialize( "Width", ref this.attributes.border.width, (short)1);
 						persist.Serialize( "Color", ref this.attributes.border.color);
 						this.attributes.border.dashStyle = (DashStyle)persist.Serialize( "Style", this.attributes.border.dashStyle, DashStyle.Solid);
 						this.attributes.borderEffect = (BorderEffect)persist.Serialize( "Effect", this.attributes.borderEffect, BorderEffect.Dark);
-						num2 = ChartUtilities.SerializeFlag( persist, "Visible", num2, (uint)AttributesFlags.NoBorders, true, false);
-						num2 = ChartUtilities.SerializeFlag( persist, "UseForLines", num2, (uint)AttributesFlags.UseBorderForLines, false, true);
-						num2 = ChartUtilities.SerializeFlag( persist, "BetweenSegments", num2, (uint)AttributesFlags.InternalBorder, false, true);
+						flags = ChartUtilities.SerializeFlag( persist, "Visible", flags, (uint)AttributesFlags.NoBorders, true, false);
+						flags = ChartUtilities.SerializeFlag( persist, "UseForLines", flags, (uint)AttributesFlags.UseBorderForLines, false, true);
+						flags = ChartUtilities.SerializeFlag( persist, "BetweenSegments", flags, (uint)AttributesFlags.InternalBorder, false, true);
 						persist.CloseElement();
 					}
 					if ( persist.OpenElement( "Line"))
@@ -123,7 +123,7 @@ namespace ChartFX.WinForms
 					}
 					// The flag bits are collected in a local copy and stored back only after the
 					// Border and Line elements have been handled.
-					this.attributes.flags = (AttributesFlags)num2;
+					this.attributes.flags = (AttributesFlags)flags;
 				}
 				else
 				{
@@ -160,7 +160,7 @@ namespace ChartFX.WinForms
 				persist.Serialize( "MarkerStep", ref this.attributes.markerStep, (short)1);
 				Gallery gallery = (Gallery)persist.Serialize( "Gallery", this.attributes.gallery, Gallery.Lines);
 				this.pointLabelOrganizer = (PointLabelOrganizer)persist.Serialize("PointLabelOrganizer", this.pointLabelOrganizer, "PointLabelOrganizer", ObjFlags.None);
-				IGalleryType galleryType3 = null;
+				IGalleryType extensionGalleryType = null;
 				// Galleries numbered above 20 carry their own index and attribute object, which
 				// are only stored in the compact format.
 				if ( (int)gallery > 20)
@@ -170,7 +170,7 @@ namespace ChartFX.WinForms
 						persist.Serialize( "GalleryIndex", ref this.attributes.galleryIndex, 0);
 						this.attributes.galleryType = (IGalleryType)persist.Serialize( "GalleryAttributes", this.attributes.galleryType, null, ObjFlags.Polymorphic);
 					}
-					galleryType3 = this.attributes.galleryType;
+					extensionGalleryType = this.attributes.galleryType;
 				}
 				// On load the gallery is applied with updateLevel raised, so restoring the file
 				// never shows the designer prompt or removes series overrides. Activation is
@@ -178,18 +178,18 @@ namespace ChartFX.WinForms
 				if ( !saving)
 				{
 					this.updateLevel++;
-					this.ActivateGallery( gallery, (int)gallery > 20 ? this.attributes.galleryIndex : (int)gallery, galleryType3, galleryType3 as IGalleryTypeEx, true);
+					this.ActivateGallery( gallery, (int)gallery > 20 ? this.attributes.galleryIndex : (int)gallery, extensionGalleryType, extensionGalleryType as IGalleryTypeEx, true);
 					AmbientUtils.SetAmbient( this.attributes.galleryType, Ambient);
 					this.updateLevel--;
 					// Every cached gallery object other than the active one still needs the chart
 					// ambient set after loading.
-					IGalleryType[] array = this.galleryTypes;
-					for ( int num3 = 0; array != null && num3 < array.Length; num3++)
+					IGalleryType[] cachedTypes = this.galleryTypes;
+					for ( int i = 0; cachedTypes != null && i < cachedTypes.Length; i++)
 					{
-						IGalleryType galleryType4 = array[num3];
-						if ( galleryType4 != this.attributes.galleryType)
+						IGalleryType cachedType = cachedTypes[i];
+						if ( cachedType != this.attributes.galleryType)
 						{
-							AmbientUtils.SetAmbient( galleryType4, Ambient);
+							AmbientUtils.SetAmbient( cachedType, Ambient);
 						}
 					}
 				}
