@@ -74,9 +74,9 @@ namespace ChartFX.WinForms
 
 		#endregion
 
-		void IDataSheetAware.a(DataSheet A_0)
+		void IDataSheetAware.a(DataSheet sheet)
 		{
-			dataSheet=A_0;
+			dataSheet=sheet;
 		}
 
 		#region IRequiresIndex

@@ -119,7 +119,7 @@ namespace ChartFX.WinForms.Internal
 {
 	public partial interface IDataSheetAware
 	{
-		void a(DataSheet A_0);
+		void a(DataSheet sheet);
 	}
 }
 
