@@ -183,29 +183,29 @@ namespace ChartFX.WinForms
         /// </summary>
         public void FillAxisRange(Brush brush, Color color, double from, double to, Axis axis)
         {
-            double num2;
-            double num3;
-            axis.GetScaledRange(out num2, out num3, true);
-            from = ChartUtilities.ClampToRange(from, num2, num3);
-            to = ChartUtilities.ClampToRange(to, num2, num3);
+            double min;
+            double max;
+            axis.GetScaledRange(out min, out max, true);
+            from = ChartUtilities.ClampToRange(from, min, max);
+            to = ChartUtilities.ClampToRange(to, min, max);
             if (from == to)
             {
                 return;
             }
             this.m_engine3D.SelectColor(this.m_gx, brush, color, BorderEffect.None);
-            int pt_ = axis.ValueToPixel(to);
+            int toPixel = axis.ValueToPixel(to);
             // One is subtracted from the from pixel so the band ends just short of that boundary
             // pixel.
-            int num4 = axis.ValueToPixel(from) - 1;
+            int fromPixel = axis.ValueToPixel(from) - 1;
             // Bands on a vertical axis run across the wall panes; bands on a horizontal axis are
             // painted through DrawWalls.
             if (!axis.IsHorizontal(this.m_scaleInfo))
             {
-                this.FillWallPanes(brush, pt_, num4);
+                this.FillWallPanes(brush, toPixel, fromPixel);
             }
             else
             {
-                this.DrawWalls(brush, pt_, num4);
+                this.DrawWalls(brush, toPixel, fromPixel);
             }
         }
 

@@ -8,9 +8,9 @@ namespace ChartFX.WinForms
         /// <summary>
         /// Uses the series' own marker size.
         /// </summary>
-        public override void DrawMarker(int A_0, int A_1, int A_2)
+        public override void DrawMarker(int x, int y, int z)
         {
-            DrawMarker(A_0, A_1, A_2, (int)m_attributesThis.markerSize);
+            DrawMarker(x, y, z, (int)m_attributesThis.markerSize);
         }
 
         public override void DrawMarker(int x, int y, int z, int size)

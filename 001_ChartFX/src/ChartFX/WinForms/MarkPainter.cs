@@ -256,7 +256,7 @@ namespace ChartFX.WinForms
 			iLimit = 0;
 
 			string strWarning;
-			bool flag1 = this.ValidateGallery(true, out strWarning);
+			bool validGallery = this.ValidateGallery(true, out strWarning);
 			// An empty content/frame mask means both parts are painted.
 			if ((mask & PaintBarAllParts) == 0)
 				mask = PaintBarAllParts;
@@ -264,7 +264,7 @@ namespace ChartFX.WinForms
 			// The background is drawn before the early returns, so it still appears with
 			// PaintNoChart or an empty chart rectangle.
 			if ((this.m_wPaintBar & PaintBarBackground) != 0)
-				this.DrawBar(this.m_wPaintBar, frame.Background, flag1, frame.Origin);
+				this.DrawBar(this.m_wPaintBar, frame.Background, validGallery, frame.Origin);
 
 			if (this.IsStyle(ChartStyles.PaintNoChart))
 				return;
@@ -282,7 +282,7 @@ namespace ChartFX.WinForms
 			bool bAxesPainted = false;
 			// Resources are prepared only for a valid gallery, and bRelease records whether they
 			// must be freed after painting.
-			bool bRelease = flag1 ? this.PrepareSeriesPass(bAxisGallery) : false;
+			bool bRelease = validGallery ? this.PrepareSeriesPass(bAxisGallery) : false;
 
 			string strNotice = ud.License.o();
 			CustomPaintEventArgs paintArgs = new CustomPaintEventArgs(this.m_gx.Graphics, m_scaleInfo.m_rcControl.Width, m_scaleInfo.m_rcControl.Height);
@@ -291,7 +291,7 @@ namespace ChartFX.WinForms
 			// and the notices below still run.
 			if (!paintArgs.Handled)
 			{
-				if (flag1)
+				if (validGallery)
 				{
 					before = this.PaintBeforeAxes(bShow3D, bAxisGallery, mask);
 					bAxesPainted = true;
