@@ -52,8 +52,8 @@ namespace ChartFX.WinForms
 				this.paddingX = painter.m_scaleInfo.LogicalToPhysical(1);
 				// No highlight style is built unless a manager exists with the On mode bit set;
 				// style then stays null and highlight checks in PaintText are skipped.
-				bool flag = owner.highlightAttributes == null || owner.highlightAttributes.HighlightManager == null || (owner.highlightAttributes.HighlightManager.Mode & HighlightModes.On) == 0;
-				if (flag)
+				bool highlightOff = owner.highlightAttributes == null || owner.highlightAttributes.HighlightManager == null || (owner.highlightAttributes.HighlightManager.Mode & HighlightModes.On) == 0;
+				if (highlightOff)
 				{
 					this.style = null;
 				}
@@ -103,8 +103,8 @@ namespace ChartFX.WinForms
 			/// </summary>
 			internal HighlightState PaintText(bool withMarker, int series, int point, int column, int row, ref System.Drawing.Rectangle bounds, string text, ref GridAxisState axisState, bool useAlternateText, bool markerHighlighted)
 			{
-				bool flag = false;
-				bool flag2 = false;
+				bool styleChanged = false;
+				bool dimmed = false;
 				HighlightState highlightState = HighlightState.Normal;
 				if (this.style != null)
 				{
@@ -113,26 +113,26 @@ namespace ChartFX.WinForms
 					highlightState = this.style.f.GetState(this.highlightType, this.pointInfo);
 					if (highlightState == HighlightState.Highlighted)
 					{
-						flag = true;
+						styleChanged = true;
 						DataGrid.DrawStyledCell(this.graphics, bounds, ref this.font, ref this.color, this.style);
 					}
 					else if (highlightState == HighlightState.Dimmed && this.style.g)
 					{
-						flag = true;
-						flag2 = true;
+						styleChanged = true;
+						dimmed = true;
 					}
 				}
 				// Custom cell styling is skipped for highlighted cells so it cannot override the
 				// highlight.
 				if (highlightState != HighlightState.Highlighted)
 				{
-					flag |= this.owner.ApplyCellStyle(this.graphics, column, row, bounds, ref this.font, ref this.color);
+					styleChanged |= this.owner.ApplyCellStyle(this.graphics, column, row, bounds, ref this.font, ref this.color);
 				}
 				if (text != null)
 				{
 					// The padded and marker-shifted rectangle is used only for drawing text. The
 					// caller's bounds are restored afterwards.
-					System.Drawing.Rectangle rectangle = bounds;
+					System.Drawing.Rectangle savedBounds = bounds;
 					bounds.Inflate(-this.paddingX, -this.paddingY);
 					if (withMarker)
 					{
@@ -143,7 +143,7 @@ namespace ChartFX.WinForms
 					}
 					if (useAlternateText)
 					{
-						if (flag2)
+						if (dimmed)
 						{
 							this.color = this.painter.DimmedColor(this.alternateText.Color);
 						}
@@ -151,13 +151,13 @@ namespace ChartFX.WinForms
 					}
 					else
 					{
-						if (flag2)
+						if (dimmed)
 						{
 							this.color = this.painter.DimmedColor(this.defaultText.Color);
 						}
 						this.defaultText.DrawString(this.graphics, this.font, text, ref bounds, this.color);
 					}
-					bounds = rectangle;
+					bounds = savedBounds;
 					if (withMarker)
 					{
 						// A zero padding means no room was set aside, so no marker is drawn.
@@ -171,7 +171,7 @@ namespace ChartFX.WinForms
 				}
 				// Reset only when this cell changed font or color, so the next cell starts from
 				// the defaults.
-				if (flag)
+				if (styleChanged)
 				{
 					this.color = System.Drawing.Color.Empty;
 					this.font = this.defaultFont;
