@@ -343,15 +343,15 @@ namespace ChartFX.WinForms
 		}
 
 		bool ILegendItemCollection.NextItem(PaintMarkBase paintMark, bool hasKeyLegends,
-			out string text1, out string text2, out ILegendBoxItem legendItem, out int index)
+			out string key, out string label, out ILegendBoxItem legendItem, out int index)
 		{
-			text1 = text2 = null;
+			key = label = null;
 			legendItem = null;
 			index = -1;
 			if(paintMark.m_currentSeries == paintMark.m_lastSeries)
 				return false;
 			bool isEqual;
-			text2 = NextItem(ref paintMark.m_currentSeries, paintMark.m_seriesSign < 0, hasKeyLegends, paintMark.m_lastSeries, out isEqual);
+			label = NextItem(ref paintMark.m_currentSeries, paintMark.m_seriesSign < 0, hasKeyLegends, paintMark.m_lastSeries, out isEqual);
 			if(isEqual)
 				return false;
 			index = paintMark.m_currentSeries;

@@ -238,7 +238,7 @@ namespace ChartFX.WinForms.Galleries
 				c = this.GetColorAt(i);
 				Brush brush = new SolidBrush(c);
 
-				Pen pen0 = this.ShowGridLines ? this._cachedBorderPen : new Pen(brush);
+				Pen bandPen = this.ShowGridLines ? this._cachedBorderPen : new Pen(brush);
 				Pen pen = (this.ShowContourLines && !this.ShowGridLines) ? this._cachedBorderPen : null;
 
 				// The last band is capped at maxY, so when the range is not a whole multiple of
@@ -264,7 +264,7 @@ namespace ChartFX.WinForms.Galleries
 					n = Engine3D.ClipPolygon(pts, npts, top, xpt2, 3);
 					if (n != 0)
 					{
-						e.Polygon3D(pb.m_gx, npts, n, brush, pen0);
+						e.Polygon3D(pb.m_gx, npts, n, brush, bandPen);
 						DrawPolyLines(pb.m_gx, e, npts, n, xpt2, pen);
 					}
 
@@ -274,7 +274,7 @@ namespace ChartFX.WinForms.Galleries
 					m = Engine3D.ClipPolygon(pts, npts, top, xpt2, 3);
 					if (m != 0)
 					{
-						e.Polygon3D(pb.m_gx, npts, m, brush, pen0);
+						e.Polygon3D(pb.m_gx, npts, m, brush, bandPen);
 						DrawPolyLines(pb.m_gx, e, npts, m, xpt2, pen);
 					}
 				}
@@ -283,17 +283,17 @@ namespace ChartFX.WinForms.Galleries
 					n = Engine3D.ClipPolygon(pts, npts, top, xpt2, 4);
 					if (n != 0)
 					{
-						e.Polygon3D(pb.m_gx, npts, n, brush, pen0);
+						e.Polygon3D(pb.m_gx, npts, n, brush, bandPen);
 						DrawPolyLines(pb.m_gx, e, npts, n, xpt2, pen);
 					}
 				}
 
 				brush.Dispose();
 
-				// When grid lines are on, pen0 is the shared cached border pen and must not be
+				// When grid lines are on, bandPen is the shared cached border pen and must not be
 				// disposed here; otherwise it is a pen made for this band.
 				if (!this.ShowGridLines)
-					pen0.Dispose();
+					bandPen.Dispose();
 			}
 		}
 
@@ -459,9 +459,9 @@ namespace ChartFX.WinForms.Galleries
 		void ILegendItemCollection.AfterLoop(PaintMarkBase pb)
 		{
 		}
-        bool ILegendItemCollection.NextItem(PaintMarkBase pb, bool bOrder, out string s, out string s2, out ILegendBoxItem icon, out int seriesIndex)
+        bool ILegendItemCollection.NextItem(PaintMarkBase pb, bool bOrder, out string key, out string label, out ILegendBoxItem icon, out int seriesIndex)
 		{
-			s = s2 = null;
+			key = label = null;
 			icon = null;
 			seriesIndex = -1;
 			if(pb.m_currentSeries == pb.m_lastSeries) return false;
@@ -486,7 +486,7 @@ namespace ChartFX.WinForms.Galleries
 			val = format.FormatNumber(nextVal);
 			val = val.PadLeft(maxWidth, ' ');
 			b.Append(val);
-            s2 = b.ToString();
+            label = b.ToString();
 			pb.m_attributesThis.markerShape = MarkerShape.None;
 			pb.m_attributesThis.color = GetColorAt(pb.m_currentSeries);
 			pb.CreateGDIObjects(true);
