@@ -164,26 +164,26 @@ namespace ChartFX.WinForms
                 if (axisPaintInfo.bAxis2)
                 {
                     titleRect.X = axisPaintInfo.xyAxis;
-                    Point3D point3D = new Point3D(titleRect.X, titleRect.Y, axisPaintInfo.zAxis);
-                    Point3D point3d = new Point3D(titleRect.X, titleRect.Bottom, axisPaintInfo.zAxis);
+                    Point3D top3D = new Point3D(titleRect.X, titleRect.Y, axisPaintInfo.zAxis);
+                    Point3D bottom3D = new Point3D(titleRect.X, titleRect.Bottom, axisPaintInfo.zAxis);
                     // The two ends of the title are projected through the 3D engine so that the
                     // title height matches the projected axis length.
-                    Point point1 = painter.m_engine3D.Project(ref point3D);
-                    Point point2 = painter.m_engine3D.Project(ref point3d);
-                    titleRect.X = point1.X + nWidth - titleRect.Width;
-                    titleRect.Y = point1.Y;
-                    titleRect.Height = point2.Y - point1.Y;
+                    Point top = painter.m_engine3D.Project(ref top3D);
+                    Point bottom = painter.m_engine3D.Project(ref bottom3D);
+                    titleRect.X = top.X + nWidth - titleRect.Width;
+                    titleRect.Y = top.Y;
+                    titleRect.Height = bottom.Y - top.Y;
                 }
                 else
                 {
                     titleRect.X = axisPaintInfo.xyAxis - nWidth;
-                    Point3D point3D = new Point3D(titleRect.X + nWidth, titleRect.Y, axisPaintInfo.zAxis);
-                    Point3D point3d = new Point3D(titleRect.X + nWidth, titleRect.Bottom, axisPaintInfo.zAxis);
-                    Point point1 = painter.m_engine3D.Project(ref point3D);
-                    Point point2 = painter.m_engine3D.Project(ref point3d);
-                    titleRect.X = point1.X - nWidth;
-                    titleRect.Y = point1.Y;
-                    titleRect.Height = point2.Y - point1.Y;
+                    Point3D top3D = new Point3D(titleRect.X + nWidth, titleRect.Y, axisPaintInfo.zAxis);
+                    Point3D bottom3D = new Point3D(titleRect.X + nWidth, titleRect.Bottom, axisPaintInfo.zAxis);
+                    Point top = painter.m_engine3D.Project(ref top3D);
+                    Point bottom = painter.m_engine3D.Project(ref bottom3D);
+                    titleRect.X = top.X - nWidth;
+                    titleRect.Y = top.Y;
+                    titleRect.Height = bottom.Y - top.Y;
                 }
             }
 

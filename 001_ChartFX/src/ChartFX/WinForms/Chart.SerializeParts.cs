@@ -73,20 +73,20 @@ namespace ChartFX.WinForms
             }
             else
             {
-                string str2 = string.Empty;
+                string key = string.Empty;
                 while (true)
                 {
-                    persist.Serialize("Key", ref str2);
+                    persist.Serialize("Key", ref key);
                     // A null or empty key ends the read loop, matching the closing key written on
                     // save.
-                    if ((str2 == null) || (str2.Length == 0))
+                    if ((key == null) || (key.Length == 0))
                     {
                         return;
                     }
                     // The value variable is reused for every pair, so each SetMessageText call
                     // gets the value just read.
                     persist.Serialize("Value", ref str);
-                    this.SetMessageText(str2, str);
+                    this.SetMessageText(key, str);
                 }
             }
         }

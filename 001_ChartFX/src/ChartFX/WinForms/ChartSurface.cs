@@ -410,10 +410,10 @@ namespace ChartFX.WinForms
 			}
 
 			IUIObject io = this.GetObjectAt(e.X, e.Y);
-			HitTestEventArgs e2 = new HitTestEventArgs(e, this, io);
+			HitTestEventArgs hitArgs = new HitTestEventArgs(e, this, io);
 			int detail = ChartUtilities.b(e);
-			this.core.OnMouseDown(e2);
-			if (e2.Handled)
+			this.core.OnMouseDown(hitArgs);
+			if (hitArgs.Handled)
 				return;
 
 			this.core.ReleaseHighlight(false);
@@ -461,11 +461,11 @@ namespace ChartFX.WinForms
 			}
 
 			this.suspendToolTip = false;
-			HitTestEventArgs e2 = new HitTestEventArgs(e, this, this.resizeUIObject);
-			this.core.OnMouseUp(e2);
+			HitTestEventArgs hitArgs = new HitTestEventArgs(e, this, this.resizeUIObject);
+			this.core.OnMouseUp(hitArgs);
 			// resizeUIObject is null when OnMouseDown returned early, for example on the license
 			// dialog or when the event was handled.
-			if (e2.Handled || this.resizeUIObject == null)
+			if (hitArgs.Handled || this.resizeUIObject == null)
 				return;
 
 			if (e.Button == MouseButtons.Left && this.highlightManager != null)
@@ -507,9 +507,9 @@ namespace ChartFX.WinForms
 			}
 
 			this.suspendToolTip = false;
-			HitTestEventArgs e2 = new HitTestEventArgs(e, this, (IHitTestElement)this.mouseTracker);
-			core.OnMouseMove(e2);
-			if (e2.Handled)
+			HitTestEventArgs hitArgs = new HitTestEventArgs(e, this, (IHitTestElement)this.mouseTracker);
+			core.OnMouseMove(hitArgs);
+			if (hitArgs.Handled)
 				return;
 
 			if (this.mouseTracker != null)

@@ -740,11 +740,11 @@ using System.Globalization;
 		{
 			if (_event != null)
 			{
-				var e1 = new Internal.CommandsEventArgs(id, index);
+				var args = new Internal.CommandsEventArgs(id, index);
 
-				e1.uiObject = uiObject;
+				args.uiObject = uiObject;
 			
-				_event(this, e1);
+				_event(this, args);
 			}
 		}
 

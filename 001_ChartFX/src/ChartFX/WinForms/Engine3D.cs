@@ -466,12 +466,12 @@ namespace ChartFX.WinForms
             start.x = x1;
             start.y = y1;
             start.z = z1;
-            System.Drawing.Point point = this.Project(ref start);
+            System.Drawing.Point startPoint = this.Project(ref start);
             end.x = x2;
             end.y = y2;
             end.z = z2;
-            System.Drawing.Point point2 = this.Project(ref end);
-            g.DrawLine(pen, point.X, point.Y, point2.X, point2.Y);
+            System.Drawing.Point endPoint = this.Project(ref end);
+            g.DrawLine(pen, startPoint.X, startPoint.Y, endPoint.X, endPoint.Y);
         }
 
         public void MoveTo3D(IGraphicsEx g, int x, int y, int z)
