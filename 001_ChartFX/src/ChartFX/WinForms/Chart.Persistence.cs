@@ -301,7 +301,7 @@ namespace ChartFX.WinForms
 			persist.Serialize("CodePage", ref this.codePage, 0);
 			// The stored content mask decides which of the sections below exist; on reading it
 			// replaces the caller's mask.
-			contents = (FileContents)persist.Serialize((string)null, (Enum)contents, (Enum)contents);
+			contents = (FileContents)persist.Serialize(null, (Enum)contents, (Enum)contents);
 			if (!forWriting)
 			{
 				persist.FileContents = (int)contents;
@@ -357,7 +357,7 @@ namespace ChartFX.WinForms
 				this.ambientColorAccent.Serialize("PlotAreaColor", persist);
 				this.ambientColorBorder.Serialize("ForeColor", persist);
 				persist.Serialize("PageColor", ref this.defaultColor);
-				this.adornment = (IAdornment)persist.Serialize("InsideBackObject", this.adornment, (string)null, ObjFlags.ObjRef);
+				this.adornment = (IAdornment)persist.Serialize("InsideBackObject", this.adornment, null, ObjFlags.ObjRef);
 			}
 
 			if ((contents & FileContents.Fonts) != 0)

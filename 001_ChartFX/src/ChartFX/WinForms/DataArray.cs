@@ -56,7 +56,7 @@ namespace ChartFX.WinForms
 
 		void IPersistable.Serialize(bool saving,IPersistBase ps)
 		{
-			_vArr=(double[][])ps.Serialize("Data",_vArr,(string)null,ObjFlags.NoSerializeIfNull);
+			_vArr=(double[][])ps.Serialize("Data",_vArr,null,ObjFlags.NoSerializeIfNull);
 			ps.Serialize("IsXValue",ref _isXValue,false);
 			ps.Serialize("Shared",ref _shared,false);
 			if (!saving)

@@ -46,9 +46,9 @@ namespace ChartFX.WinForms
 			if (HasRealData)
 			{
 				// serialize Y values
-				m_arrayValue = (IDataArrayEx)pb.Serialize("Y", m_arrayValue, (string)null, ObjFlags.None);
-				m_arrayXValue = (IDataArrayEx)pb.Serialize("X", m_arrayXValue, (string)null, ObjFlags.None);
-				m_arrayYFrom = (IDataArrayEx)pb.Serialize("YFrom", m_arrayYFrom, (string)null, ObjFlags.None);
+				m_arrayValue = (IDataArrayEx)pb.Serialize("Y", m_arrayValue, null, ObjFlags.None);
+				m_arrayXValue = (IDataArrayEx)pb.Serialize("X", m_arrayXValue, null, ObjFlags.None);
+				m_arrayYFrom = (IDataArrayEx)pb.Serialize("YFrom", m_arrayYFrom, null, ObjFlags.None);
 			}
 			else if (!saving)
 			{
