@@ -45,7 +45,7 @@ namespace ChartFX.WinForms.Gauge
 			}
 		}
 
-		void ChartFX.WinForms.Internal.IPersistable.Serialize(bool loading, ChartFX.WinForms.Internal.IPersistBase ps)
+		void ChartFX.WinForms.Internal.IPersistable.Serialize(bool saving, ChartFX.WinForms.Internal.IPersistBase ps)
 		{
 			int value = (int)this.alignment;
 			ps.Serialize("Alignment", ref value, (int)ContentAlignment.MiddleCenter);

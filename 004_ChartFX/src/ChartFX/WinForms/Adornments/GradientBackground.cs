@@ -362,7 +362,7 @@ namespace ChartFX.WinForms.Adornments
 		}
 
 		// IPersistable interface
-		void IPersistable.Serialize(bool loading, IPersistBase pb)
+		void IPersistable.Serialize(bool saving, IPersistBase pb)
 		{
 			this.M_Type = (GradientType)pb.Serialize("Type",
 				(Enum)this.M_Type, (Enum)GradientType.Vertical);

@@ -41,7 +41,7 @@ namespace ChartFX.WinForms.Adornments
 			return "Image";
 		}
 
-		void IPersistable.Serialize(bool fLoading, IPersistBase ps)
+		void IPersistable.Serialize(bool saving, IPersistBase ps)
 		{
 			this.mode = (ImageMode)ps.Serialize("Mode", (System.Enum)this.mode, (System.Enum)ImageMode.Stretch);
 
@@ -50,7 +50,7 @@ namespace ChartFX.WinForms.Adornments
 
 			// The pixel format is cached from the loaded image, because assigning the field
 			// directly bypasses the Image setter.
-			if (!fLoading)
+			if (!saving)
 				this.pixelFormat = image == null ? PixelFormat.Undefined : image.PixelFormat;
 		}
 

@@ -73,10 +73,10 @@ namespace ChartFX.WinForms.Adornments {
 		/// layout first. SetType then rebuilds the loader and carries that color over, because it
 		/// captures frm.SkinColor before disposing.
 		/// </summary>
-		void IPersistable.Serialize(bool reader, IPersistBase writer) {
-			type = (ImageBorderType)writer.Serialize("Type", type, ImageBorderType.RoundedShadow);
-			writer.Serialize("Color", ref frm.SkinColor);
-			if (!reader) {
+		void IPersistable.Serialize(bool saving, IPersistBase ps) {
+			type = (ImageBorderType)ps.Serialize("Type", type, ImageBorderType.RoundedShadow);
+			ps.Serialize("Color", ref frm.SkinColor);
+			if (!saving) {
 				SetType(type, true);
 			}
 		}

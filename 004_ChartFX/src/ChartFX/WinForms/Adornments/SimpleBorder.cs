@@ -22,10 +22,10 @@ namespace ChartFX.WinForms.Adornments {
 		/// The same call reads or writes; Type defaults to Color and InternalOpposite to false when
 		/// absent.
 		/// </summary>
-		void Internal.IPersistable.Serialize(bool bRead, Internal.IPersistBase obj) {
-			borderType = (SimpleBorderType)obj.Serialize("Type", borderType, SimpleBorderType.Color);
-			obj.Serialize("Color", ref clrBorder);
-			obj.Serialize("InternalOpposite", ref internalOpposite, false);
+		void Internal.IPersistable.Serialize(bool saving, Internal.IPersistBase ps) {
+			borderType = (SimpleBorderType)ps.Serialize("Type", borderType, SimpleBorderType.Color);
+			ps.Serialize("Color", ref clrBorder);
+			ps.Serialize("InternalOpposite", ref internalOpposite, false);
 		}
 
 		/// <summary>
