@@ -36,11 +36,11 @@ internal sealed class SignificantDigitRounder
 
 		int pow = DesignerUtilities.ConvertDoubleToInt(Math.Abs(d));
 
-		string str3 = string.Format(CultureInfo.InvariantCulture, "{0}", Math.Abs(d));
+		string absText = string.Format(CultureInfo.InvariantCulture, "{0}", Math.Abs(d));
 		int dgt1 = 0;
 
 		// This takes the first significant digit of the invariant text, such as 4 from "0.0042".
-		foreach (char digt in str3)
+		foreach (char digt in absText)
 		{
 			if (digt == '0' || digt == '.')
 				continue;
@@ -49,17 +49,17 @@ internal sealed class SignificantDigitRounder
 			break;
 		}
 
-		int num6 = (pow < 0) ? pow + 1 : pow;
+		int place = (pow < 0) ? pow + 1 : pow;
 
-		double num7 = Math.Pow(10.0, (double) (num6 - 2)) * 5.0;
-		double number = dgt1 * Math.Pow(10.0, (double) (num6 - 1));
+		double halfStep = Math.Pow(10.0, (double) (place - 2)) * 5.0;
+		double number = dgt1 * Math.Pow(10.0, (double) (place - 1));
 
 		// The number is rounded up in steps of half the next lower power of ten, at most twice,
 		// until it reaches dMax. In Inclusive mode it stops when the two are equal.
 		if (CompareAbsolute(number, dMax, mode) < 0)
-			number += num7;
+			number += halfStep;
 		if (CompareAbsolute(number, dMax, mode) < 0)
-			number += num7;
+			number += halfStep;
 
 		return number * Math.Sign(d);
 	}
