@@ -44,13 +44,13 @@ internal class MaskedElement : ElementBase, IMaskable
 		this.maskState = model.CreateMaskState();
 		this.viewTransform = new ViewTransform(model, orientation, alignment);
 		ArrayList arrayLists = new ArrayList();
-		bool flag = this.model.SeparatesEffects();
+		bool separatesEffects = this.model.SeparatesEffects();
 		for (int i = 0; i < this.model.Shapes().Count; i++)
 		{
 			Shape item = this.model.Shapes().GetShape(i);
 			// When the model flag is set, special-effect shapes and shapes with no mask type are
 			// left out of the cached paths.
-			if (flag && ((item.MaskType() & MaskTypes.SpecialEffects) != 0 || item.MaskType() == 0))
+			if (separatesEffects && ((item.MaskType() & MaskTypes.SpecialEffects) != 0 || item.MaskType() == 0))
 			{
 				continue;
 			}
