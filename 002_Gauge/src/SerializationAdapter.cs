@@ -35,10 +35,9 @@ internal sealed class SerializationHelper
 	{
 		ObjFlags flags = flagsIn & ObjFlags.Serializable;
 
-        // Only the Serializable bit and bit 512 carry over to children; bit 512 is turned into
+        // Only the Serializable bit and the Final bit carry over to children; Final is turned into
         // ValueOf.
-        const ObjFlags sfxVoph = (ObjFlags)512;
-		if ( (int)( flagsIn & sfxVoph ) != 0 )
+		if ( (int)( flagsIn & ObjFlags.Final ) != 0 )
 			flags |= ObjFlags.ValueOf;
 		return flags;
 	}
