@@ -144,7 +144,7 @@ internal sealed class PersistReader : PersistBase, IPersistBase
 
 	bool IPersistBase.Serialize(string name, ref string v)
 	{
-		return this.Serialize(name, ref v, (string)null);
+		return this.Serialize(name, ref v, null);
 	}
 
 

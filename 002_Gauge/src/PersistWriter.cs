@@ -138,7 +138,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 
 	bool IPersistBase.Serialize(string name, ref string v)
 	{
-		return this.Serialize(name, ref v, (string)null);
+		return this.Serialize(name, ref v, null);
 	}
 
 
