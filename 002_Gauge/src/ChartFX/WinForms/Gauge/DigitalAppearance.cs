@@ -324,10 +324,10 @@ namespace ChartFX.WinForms.Gauge
             // Scales the model units to the target size. It then shifts up by one scaled character
             // height, so the row's bottom edge lies on the origin.
             panel.Zoom(actualHeight);
-            panel.Offset(new PointF(0, (float)(-DigitalAdapter.CharacterHeight() * actualHeight)));
+            panel.Offset(new PointF(0, -DigitalAdapter.CharacterHeight() * actualHeight));
 
             // The background covers the whole row: actualWidth wide and one scaled character high.
-            CharacterShape background = new CharacterShape(this, new SizeF(actualWidth, (float)(actualHeight * DigitalAdapter.CharacterHeight())), PointF.Empty);
+            CharacterShape background = new CharacterShape(this, new SizeF(actualWidth, actualHeight * DigitalAdapter.CharacterHeight()), PointF.Empty);
 
             RootNode.Insert(background.Render());
         }
