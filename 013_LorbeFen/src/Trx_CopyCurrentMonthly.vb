@@ -80,30 +80,30 @@ Public Class Trx_CopyCurrentMonthly
                     ' string literal.
                     Sql = "SELECT * FROM M_CurrencyDetail_Budget WITH (NOLOCK) WHERE Fin_Period_Code='" & Replace(cboPeriod.Text("Fin_Period_Code"), "'", "''") & "'"
                     Ds = DralaNorBusiness.clsConnection.gf_ExecuteDataset(Sql)
-                    Dim dt1 As DataTable = Ds.Tables(0)
+                    Dim dtBudgetRates As DataTable = Ds.Tables(0)
                     ' Existing budget rates need a second confirmation, and cancelling resets the
                     ' bar.
-                    If dt1.Rows.Count > 0 Then
+                    If dtBudgetRates.Rows.Count > 0 Then
                         lvResult = gclsError.gf_ErrorHandler("Currency Exist,Do you want to overwrite it?", MessageBoxButtons.OKCancel, MessageBoxIcon.Warning, True)
                         If lvResult = Windows.Forms.DialogResult.Cancel Then
                             ProgressBarCOA.Value = 0
                             Exit Sub
                         End If
                     End If
-                    dt1 = Nothing
+                    dtBudgetRates = Nothing
                     ProgressBarCOA.Value = ProgressBarCOA.Value + 5
 
                     Sql = "SELECT * FROM M_CurrencyDetail WITH (NOLOCK) WHERE Fin_Period_Code='" & Replace(cboPeriod.Text("Fin_Period_Code"), "'", "''") & "'"
                     Ds.Dispose()
                     Ds = DralaNorBusiness.clsConnection.gf_ExecuteDataset(Sql)
-                    Dim dt2 As DataTable = Ds.Tables(0)
+                    Dim dtCurrentRates As DataTable = Ds.Tables(0)
                     ' Stop before saving when the current schedule has no rates for this period.
-                    If dt2.Rows.Count = 0 Then
+                    If dtCurrentRates.Rows.Count = 0 Then
                         gclsError.gf_ErrorHandler("No currency to copy.", MessageBoxButtons.OK, MessageBoxIcon.Warning, True)
                         ProgressBarCOA.Value = 0
                         Exit Sub
                     End If
-                    dt2 = Nothing
+                    dtCurrentRates = Nothing
                     ProgressBarCOA.Value = ProgressBarCOA.Value + 5
 
                     Dim gobjDGVEntry As New DrateTix.FMerge_DataGridViewEntry
@@ -124,7 +124,7 @@ Public Class Trx_CopyCurrentMonthly
                         ProgressBarCOA.Maximum = CountPeriod
                         ' Each pass moves this form's period lookup, so after the loop it shows
                         ' the last period copied.
-                        For i1 As Integer = 1 To CountPeriod
+                        For periodNo As Integer = 1 To CountPeriod
                             ProgressBarCOA.Value = ProgressBarCOA.Value + 1
                             If pclsCurrencyMonthly.pgTransactionYearType = "Year" Then
                                 ' In Year mode every pass selects the same CurrentYear row.
@@ -132,9 +132,9 @@ Public Class Trx_CopyCurrentMonthly
                             ElseIf pclsCurrencyMonthly.pgTransactionYearType = "Quarter" Then
                                 ' Quarters and periods are selected by their number, 1 to
                                 ' CountPeriod.
-                                cboPeriod.ReturnID(i1, "Fin_Quater_Code")
+                                cboPeriod.ReturnID(periodNo, "Fin_Quater_Code")
                             Else
-                                cboPeriod.ReturnID(i1, "FiscalPeriod")
+                                cboPeriod.ReturnID(periodNo, "FiscalPeriod")
                             End If
                             ' The one grid entry is reused and initialised again for whichever
                             ' period is now selected.
