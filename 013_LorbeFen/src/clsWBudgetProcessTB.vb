@@ -1082,7 +1082,7 @@ Public Class clsWBudgetProcessTB
     ''' the M_Year rows for CurrentYear. With ImportType "CopyType" the workbook is not read, and
     ''' only IntQP is set.
     ''' </summary>
-    Public Function gf_CheckMultiPeriod(ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef IntQP As Integer, ByRef ds2 As DataSet, Optional ByVal ImportType As String = "") As Boolean
+    Public Function gf_CheckMultiPeriod(ByRef txtLocation As DrateTix.FMerge_TextBox, ByRef IntQP As Integer, ByRef dsTemplate As DataSet, Optional ByVal ImportType As String = "") As Boolean
         Try
             Dim sSql As String
             Dim dsQP As New DataSet
@@ -1104,14 +1104,14 @@ Public Class clsWBudgetProcessTB
             End With
 
             If ImportType <> "CopyType" Then
-                If ExcelConnectionMP(txtLocation.Text, ds2, "TB$") Then
+                If ExcelConnectionMP(txtLocation.Text, dsTemplate, "TB$") Then
                     Dim sMessage As String
                     ' The count relies on each period taking two columns after Code and
                     ' Description. For example, 12 periods need 12 * 2 + 2 = 26 columns, and 26 /
                     ' 2 - 1 = 12. The division gives a Double that is then stored in an Integer,
                     ' so an odd count rounds to the even neighbour: 27 columns give 12.5, which is
                     ' stored as 12.
-                    Dim cntTotalColumn As Integer = (ds2.Tables(0).Columns.Count / 2) - 1
+                    Dim cntTotalColumn As Integer = (dsTemplate.Tables(0).Columns.Count / 2) - 1
                     If cntTotalColumn <> IntQP Then
                         sMessage = ""
                         If cntTotalColumn > IntQP Then
@@ -1155,25 +1155,25 @@ Public Class clsWBudgetProcessTB
             command.CommandText = "SELECT * FROM [" & ExcelSheetName & "]"
             adapter.SelectCommand = command
             adapter.SelectCommand.Connection = connection
-            Dim ds3 As New DataSet
+            Dim dsSheet As New DataSet
             connection.Open()
-            adapter.Fill(ds3, "ImportTable")
+            adapter.Fill(dsSheet, "ImportTable")
             connection.Close()
             Dim dr() As DataRow
             ' DataTable.Select needs a literal that matches the column type. When Excel gives
             ' column A a numeric type, blanks are tested against 0; otherwise they are tested
             ' against an empty string.
-            If ds3.Tables(0).Columns(0).DataType.ToString = "System.Double" Or
-               ds3.Tables(0).Columns(0).DataType.ToString = "System.Decimal" Or
-               ds3.Tables(0).Columns(0).DataType.ToString = "System.Int32" Or
-               ds3.Tables(0).Columns(0).DataType.ToString = "System.Int16" Or
-               ds3.Tables(0).Columns(0).DataType.ToString = "System.Int64" Then
+            If dsSheet.Tables(0).Columns(0).DataType.ToString = "System.Double" Or
+               dsSheet.Tables(0).Columns(0).DataType.ToString = "System.Decimal" Or
+               dsSheet.Tables(0).Columns(0).DataType.ToString = "System.Int32" Or
+               dsSheet.Tables(0).Columns(0).DataType.ToString = "System.Int16" Or
+               dsSheet.Tables(0).Columns(0).DataType.ToString = "System.Int64" Then
                 ' These filters name columns F1 and F2. The provider gives those names when the
                 ' header cells of columns A and B are empty, so the template is expected to leave
                 ' those two header cells blank.
-                dr = ds3.Tables(0).Select("ISNULL(F1,0) = 0 AND ISNULL(F2,'') <> ''")
+                dr = dsSheet.Tables(0).Select("ISNULL(F1,0) = 0 AND ISNULL(F2,'') <> ''")
             Else
-                dr = ds3.Tables(0).Select("ISNULL(F1,'') = '' AND ISNULL(F2,'') <> ''")
+                dr = dsSheet.Tables(0).Select("ISNULL(F1,'') = '' AND ISNULL(F2,'') <> ''")
             End If
             ' Rows that have a description but no code mark the file as unusable. In that case
             ' lDataset is not filled at all.
