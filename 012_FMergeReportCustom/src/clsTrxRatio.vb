@@ -31,33 +31,33 @@ Public Class clsTrxRatio
     ''' </summary>
     Public Overloads Function gf_SaveRecord(ByRef intReport As Integer, ByRef intRow As String, ByRef strGroup As String, ByRef strFromCode As String, ByRef strToCode As String) As Boolean
 
-        Dim param0 As SqlParameter
-        Dim param1 As SqlParameter
-        Dim param2 As SqlParameter
-        Dim param3 As SqlParameter
-        Dim param4 As SqlParameter
-        Dim param5 As SqlParameter
+        Dim prmRatioReport As SqlParameter
+        Dim prmRatioRow As SqlParameter
+        Dim prmRatioGroup As SqlParameter
+        Dim prmFromCOA As SqlParameter
+        Dim prmToCOA As SqlParameter
+        Dim prmLoginId As SqlParameter
         Dim strSPName As String
         Try
             strSPName = "Finproc_Trx_Ratio_Detail_Update"
 
-            param0 = New SqlParameter("@Fin_RatioReport", SqlDbType.Int)
-            param1 = New SqlParameter("@RatioRow", SqlDbType.Int)
-            param2 = New SqlParameter("@RatioGroup", SqlDbType.NVarChar)
+            prmRatioReport = New SqlParameter("@Fin_RatioReport", SqlDbType.Int)
+            prmRatioRow = New SqlParameter("@RatioRow", SqlDbType.Int)
+            prmRatioGroup = New SqlParameter("@RatioGroup", SqlDbType.NVarChar)
             ' Only @FromCOA has a size, so at most 10 characters of the from code are sent.
-            param3 = New SqlParameter("@FromCOA", SqlDbType.NVarChar, 10)
-            param4 = New SqlParameter("@ToCOA", SqlDbType.NVarChar)
-            param5 = New SqlParameter("@LoginId", SqlDbType.NVarChar)
+            prmFromCOA = New SqlParameter("@FromCOA", SqlDbType.NVarChar, 10)
+            prmToCOA = New SqlParameter("@ToCOA", SqlDbType.NVarChar)
+            prmLoginId = New SqlParameter("@LoginId", SqlDbType.NVarChar)
 
-            param0.Value = intReport
-            param1.Value = intRow
-            param2.Value = strGroup
-            param3.Value = strFromCode
-            param4.Value = strToCode
+            prmRatioReport.Value = intReport
+            prmRatioRow.Value = intRow
+            prmRatioGroup.Value = strGroup
+            prmFromCOA.Value = strFromCode
+            prmToCOA.Value = strToCode
             ' The login comes from the shared clsData.intLoginId, not from the caller.
-            param5.Value = clsData.intLoginId
+            prmLoginId.Value = clsData.intLoginId
 
-            clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, strSPName, param0, param1, param2, param3, param4, param5)
+            clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, strSPName, prmRatioReport, prmRatioRow, prmRatioGroup, prmFromCOA, prmToCOA, prmLoginId)
             Return True
         Catch ex As Exception
             Return False
@@ -174,21 +174,21 @@ Public Class clsTrxRatio
     Public Overloads Function gf_IntializeForm(ByRef intFinCode As Integer) As System.Data.DataSet
 
         Dim ds As DataSet
-        Dim param0 As SqlParameter
-        Dim param1 As SqlParameter
+        Dim prmRatioReport As SqlParameter
+        Dim prmRatioRow As SqlParameter
         Dim strSPName As String
 
         Try
             strSPName = "Finproc_Trx_Ratio_Detail_Select"
 
-            param0 = New SqlParameter("@Fin_RatioReport", SqlDbType.Int)
-            param1 = New SqlParameter("@RatioRow", SqlDbType.Int)
+            prmRatioReport = New SqlParameter("@Fin_RatioReport", SqlDbType.Int)
+            prmRatioRow = New SqlParameter("@RatioRow", SqlDbType.Int)
 
-            param0.Value = intFinCode
+            prmRatioReport.Value = intFinCode
             ' The row is always 0 here; only the report code varies.
-            param1.Value = 0
+            prmRatioRow.Value = 0
 
-            ds = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Trx_Ratio_Detail_Select", param0, param1)
+            ds = clsConnection.gf_ExecuteStoredProcedureDataSet(CommandType.StoredProcedure, "Finproc_Trx_Ratio_Detail_Select", prmRatioReport, prmRatioRow)
 
             Return ds
         Catch ex As Exception
