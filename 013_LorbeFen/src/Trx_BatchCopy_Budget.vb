@@ -60,7 +60,7 @@ Public Class Trx_BatchCopy_Budget
         Dim strErrorMessage As String
         Dim selectTable As DataTable
         Dim clik As DialogResult
-        Dim pTemp As DrateTix.FMerge_TextBox
+        Dim txtUnusedLocation As DrateTix.FMerge_TextBox
         Dim threadProcessBar As System.Threading.Thread
         Dim i As Integer
         Dim pstrFromFinancialYear As String
@@ -78,7 +78,7 @@ Public Class Trx_BatchCopy_Budget
 
         Try
 
-            pTemp = New DrateTix.FMerge_TextBox
+            txtUnusedLocation = New DrateTix.FMerge_TextBox
             threadProcessBar = Nothing
             threadProcessBar = New System.Threading.Thread(AddressOf GlobalModule.BackgroundProcessBar)
 
@@ -151,7 +151,7 @@ Public Class Trx_BatchCopy_Budget
 
             ' intPeriodCount is not assigned anywhere else in this method. If it is still 0
             ' afterwards, the audit loop below runs no iterations.
-            If pclsWBudgetProcessTB.gf_CheckMultiPeriod(pTemp, intPeriodCount, dtsTBRecord, "CopyType") = False Then
+            If pclsWBudgetProcessTB.gf_CheckMultiPeriod(txtUnusedLocation, intPeriodCount, dtsTBRecord, "CopyType") = False Then
                 Call gf_RollbackTrans()
                 gclsError.gf_ErrorHandler("TBImportFailed", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, False)
                 Exit Sub

@@ -76,12 +76,12 @@ Public Class Trx_CopyBudgetPlan
 
         Try
 
-            Dim textb As New FMerge_TextBox
+            Dim txtUnusedLocation As New FMerge_TextBox
             Dim intPeriodCode As Integer
-            Dim thread1 As System.Threading.Thread = Nothing
+            Dim threadProcessBar As System.Threading.Thread = Nothing
             ' The thread is created here but started only after the source rows and rates are
             ' loaded. It runs BackgroundProcessBar alongside the copy.
-            thread1 = New Threading.Thread(AddressOf BackgroundProcessBar)
+            threadProcessBar = New Threading.Thread(AddressOf BackgroundProcessBar)
             Dim cboCPeriod As New FMerge_LookUp
             clsExtended.gf_retrieveLookUpPeriod(cboCPeriod, "")
             ' cboCPeriod is loaded with the period list and set to the destination period. The
@@ -134,14 +134,14 @@ Public Class Trx_CopyBudgetPlan
 
             'start thread
             Me.Cursor = Cursors.WaitCursor
-            thread1.Priority = Threading.ThreadPriority.Highest
+            threadProcessBar.Priority = Threading.ThreadPriority.Highest
             ' As a background thread it does not keep the process alive once the form closes.
-            thread1.IsBackground = True
-            thread1.Start()
+            threadProcessBar.IsBackground = True
+            threadProcessBar.Start()
 
             ' This check runs before any write step. A False result rolls back the transaction
             ' that has just been opened.
-            If pclsWBudgetProcessTB.gf_CheckMultiPeriod(textb, intPeriodCode, dsBudgetCheck, "CopyType") = False Then
+            If pclsWBudgetProcessTB.gf_CheckMultiPeriod(txtUnusedLocation, intPeriodCode, dsBudgetCheck, "CopyType") = False Then
                 clsConnection.gf_RollbackTrans()
                 pclsError.gf_ErrorHandler("TBImportFailed", MessageBoxButtons.OK, MessageBoxIcon.Warning, False)
                 Exit Sub
