@@ -544,7 +544,7 @@ ByRef lblFromPeriod As Label) As Boolean
             SP_Parameters_RemoveZero.Value() = chkRemoveZero.Checked
             SP_Parameters_CashFlow.Value() = False
             SP_Parameters_ShowAcc.Value() = chkShowDetail.Checked
-            SP_Parameters_intCustomize.Value() = CInt(intCustomize)
+            SP_Parameters_intCustomize.Value() = intCustomize
             SP_Parameters_Plan.Value() = intBudgetType.Text("Fin_BudgetPlan_Code")
             SP_Parameters_PriorYear.Value() = chkPriorYear.Checked
             SP_Parameters_Percentage.Value() = chkPercentage.Checked
