@@ -150,7 +150,7 @@ internal sealed class PersistReader : PersistBase, IPersistBase
 
 	bool IPersistBase.Serialize(string name, ref Gdi.Image v)
 	{
-		return this.Serialize(name, ref v, (ObjFlags)0);
+		return this.Serialize(name, ref v, ObjFlags.None);
 	}
 
 	public object SerializeAsFont(string name, object o, ObjFlags flags)
@@ -238,7 +238,7 @@ internal sealed class PersistReader : PersistBase, IPersistBase
 
 	bool IPersistBase.Serialize(string name, ref Gdi.Font v)
 	{
-		v = (Gdi.Font)SerializeAsFont(name, v, (ObjFlags)0);
+		v = (Gdi.Font)SerializeAsFont(name, v, ObjFlags.None);
 		return true;
 	}
 

@@ -144,7 +144,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 
 	bool IPersistBase.Serialize(string name, ref Gdi.Image v)
 	{
-		return this.Serialize(name, ref v, (ObjFlags)0);
+		return this.Serialize(name, ref v, ObjFlags.None);
 	}
 
 	public object SerializeAsFont(string name, object o, ObjFlags flags)
@@ -286,7 +286,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 	private bool Reference(Type t)
 	{
 		long dummy; //id
-		return Reference(t, out dummy, (ObjFlags)0);
+		return Reference(t, out dummy, ObjFlags.None);
 	}
 
 	/// <summary>
@@ -503,7 +503,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 					{
 						// serialize simple value types
 						bw.Write((byte)1);
-						WriteData(name, v, (ObjFlags)0);
+						WriteData(name, v, ObjFlags.None);
 					}
 
 				}
@@ -519,7 +519,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 			{
 				// serialize objects
 				bw.Write((byte)2);
-				Serialize(name, v, null, (ObjFlags)0);
+				Serialize(name, v, null, ObjFlags.None);
 			}
 		}
 		else
@@ -624,7 +624,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 
 	bool IPersistBase.Serialize(string name, ref Gdi.Font v)
 	{
-		SerializeAsFont(name, v, (ObjFlags)0);
+		SerializeAsFont(name, v, ObjFlags.None);
 		return true;
 	}
 
