@@ -85,7 +85,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 		// Colors take a fixed layout: -2 for empty, a KnownColor value for system colors, or -1
 		// followed by A, R, G, B bytes.
 		bw.Write(ElementBool); //is not null
-		bw.Write((byte)1); //simple data
+		bw.Write(ElementValue); //simple data
 		if(v.IsEmpty)
 			bw.Write((short)-2); //empty color
 		else
@@ -486,7 +486,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 				{
 					// serialize Color as value type
 					Gdi.Color tmpcolor = (Gdi.Color)v;
-					bw.Write((byte)1);
+					bw.Write(ElementValue);
 					this.Serialize(name, ref tmpcolor, Gdi.Color.Empty);
 				}
 				else
@@ -502,7 +502,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 					else
 					{
 						// serialize simple value types
-						bw.Write((byte)1);
+						bw.Write(ElementValue);
 						WriteData(name, v, ObjFlags.None);
 					}
 
@@ -518,7 +518,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 			else
 			{
 				// serialize objects
-				bw.Write((byte)2);
+				bw.Write(ElementObject);
 				Serialize(name, v, null, ObjFlags.None);
 			}
 		}
