@@ -512,7 +512,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
                 if(itemType.IsArray)
 			{
 				// serialize arrays
-				bw.Write((byte)ElementArray);        // array data
+				bw.Write(ElementArray);        // array data
 				Array(itemType, v);
 			}
 			else
