@@ -242,25 +242,25 @@ internal class DesignerUtilities
 	}
 
 	/// <summary>
-	/// Rounds a float.
+	/// The place of a float's first significant digit.
 	/// </summary>
 	/// <param name="value">The value.</param>
 	/// <returns></returns>
-	public static int ConvertSingleToInt(float value)
+	public static int FirstDigitPlace(float value)
 	{
 		NumericHelper math = new NumericHelper(value);
-		return math.Round();
+		return math.FirstDigitPlace();
 	}
 
 	/// <summary>
-	/// Rounds a double.
+	/// The place of a double's first significant digit.
 	/// </summary>
 	/// <param name="value">The value.</param>
 	/// <returns></returns>
-	public static int ConvertDoubleToInt(double value)
+	public static int FirstDigitPlace(double value)
 	{
 		NumericHelper math = new NumericHelper(value);
-		return math.Round();
+		return math.FirstDigitPlace();
 	}
 
 	/// <summary>

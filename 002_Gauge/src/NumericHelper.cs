@@ -17,7 +17,7 @@ internal sealed class NumericHelper
 	/// of 1 and more (42 gives 2), minus one less the count of zeros after the point below 1 (0.42
 	/// gives -1, 0.0042 gives -3); zero gives 0.
 	/// </summary>
-	public int Round()
+	public int FirstDigitPlace()
 	{
 		double magnitude = Math.Abs(this.value);
 		if (magnitude == 0.0 || double.IsNaN(magnitude) || double.IsInfinity(magnitude))

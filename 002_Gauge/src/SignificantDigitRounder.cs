@@ -34,7 +34,7 @@ internal sealed class SignificantDigitRounder
 				? 0
 				: 100;
 
-		int pow = DesignerUtilities.ConvertDoubleToInt(Math.Abs(d));
+		int pow = DesignerUtilities.FirstDigitPlace(Math.Abs(d));
 
 		string absText = string.Format(CultureInfo.InvariantCulture, "{0}", Math.Abs(d));
 		int dgt1 = 0;

@@ -29,10 +29,10 @@ namespace ChartFX.WinForms.Gauge.Designer
         }
 
         /// <summary>
-        /// Default precision is taken from the bounds through ConvertSingleToInt, e.g. for 0.1 and
+        /// Default precision is taken from the bounds through FirstDigitPlace, e.g. for 0.1 and
         /// 2.0 as used on BaseImage.Size.
         /// </summary>
-        public PercentageAttribute(float min, float max):this(min, max, Math.Abs(Math.Min(DesignerUtilities.ConvertSingleToInt(min), DesignerUtilities.ConvertSingleToInt(max))))
+        public PercentageAttribute(float min, float max):this(min, max, Math.Abs(Math.Min(DesignerUtilities.FirstDigitPlace(min), DesignerUtilities.FirstDigitPlace(max))))
         {
         }
 
@@ -41,7 +41,7 @@ namespace ChartFX.WinForms.Gauge.Designer
         /// </summary>
         private static int GetDecimalCount(float value)
         {
-            return Math.Abs(Math.Min(0, DesignerUtilities.ConvertSingleToInt(value)));
+            return Math.Abs(Math.Min(0, DesignerUtilities.FirstDigitPlace(value)));
         }
 
         #region IPercentageAttribute Membersh
