@@ -74,7 +74,7 @@ Public Class clsAutomationNTFSTranx
             dtblNTFSTranxMain = New DataTable
             dtblNTFSTranxSub = New DataTable
 
-            strDefaultLoc = CType(txtDefaultLoc.Text.Trim, Object)
+            strDefaultLoc = txtDefaultLoc.Text.Trim
             strMessage = ""
             ProgressBar.Maximum = 100
             ProgressBar.Value = 0
@@ -1609,17 +1609,17 @@ Public Class clsAutomationNTFSTranx
             ' The key of the inserted row comes back through this output parameter and is used to
             ' link child rows.
             prmFin_Notes_Section_CodeReturn.Direction = ParameterDirection.Output
-            prmFin_Notes_Section_CodeReturn.Value = CType("", Object)
+            prmFin_Notes_Section_CodeReturn.Value = ""
 
-            prmFin_Notes_Section_Code.Value = CType(0, Object)
+            prmFin_Notes_Section_Code.Value = 0
 
             With dtblNTFSSection
                 If .Rows.Count > 0 Then
                     For intRowNo = 0 To .Rows.Count - 1
-                        prmGroupCode.Value = CType(GroupId, Object)
-                        prmCode.Value = CType(clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SectionCode")), Object)
-                        prmDescription.Value = CType(clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Section")), Object)
-                        prmLoginID.Value = CType(LoginId, Object)
+                        prmGroupCode.Value = GroupId
+                        prmCode.Value = clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SectionCode"))
+                        prmDescription.Value = clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Section"))
+                        prmLoginID.Value = LoginId
 
                         ' The audit entry is written before the insert. A False result makes the
                         ' caller roll back the transaction.
@@ -1724,36 +1724,36 @@ Public Class clsAutomationNTFSTranx
             prmFin_NTFS_Tranx_Main_CodeReturn = New SqlClient.SqlParameter("@Fin_NTFS_Tranx_Main_CodeReturn", SqlDbType.Int)
             cmdText = "Finproc_M_Notes_MainTranxInsert"
             prmFin_NTFS_Tranx_Main_CodeReturn.Direction = ParameterDirection.Output
-            prmFin_NTFS_Tranx_Main_CodeReturn.Value = CType("", Object)
+            prmFin_NTFS_Tranx_Main_CodeReturn.Value = ""
 
-            prmFin_Notes_MainTranx_Code.Value = CType(0, Object)
+            prmFin_Notes_MainTranx_Code.Value = 0
 
             With dtblNTFSTranxMain
                 If .Rows.Count > 0 Then
                     For intRowNo = 0 To .Rows.Count - 1
-                        prmGroupCode.Value = CType(GroupId, Object)
-                        prmCode.Value = CType(clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Code")), Object)
-                        prmDescription.Value = CType(clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Description")), Object)
+                        prmGroupCode.Value = GroupId
+                        prmCode.Value = clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Code"))
+                        prmDescription.Value = clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Description"))
                         If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("IsAlternateText")) = "Yes" Then
-                            prmIsAlternateText.Value = CType(True, Object)
+                            prmIsAlternateText.Value = True
                         Else
-                            prmIsAlternateText.Value = CType(False, Object)
+                            prmIsAlternateText.Value = False
                         End If
-                        prmAlternateText.Value = CType(clsExtended.IsDBStrNull(.Rows(intRowNo).Item("AlternateText")), Object)
+                        prmAlternateText.Value = clsExtended.IsDBStrNull(.Rows(intRowNo).Item("AlternateText"))
                         ' This is '' only if the section save could not supply a key for this
                         ' row's SectionCode.
-                        prmFin_Notes_Section_Code.Value = CType(clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Fin_Notes_Section_Code")), Object)
+                        prmFin_Notes_Section_Code.Value = clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Fin_Notes_Section_Code"))
                         If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("HideRptRow")) = "Yes" Then
-                            prmHideRptRow.Value = CType(True, Object)
+                            prmHideRptRow.Value = True
                         Else
-                            prmHideRptRow.Value = CType(False, Object)
+                            prmHideRptRow.Value = False
                         End If
                         If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("HideRptRowDesc")) = "Yes" Then
-                            prmHideRptRowDesc.Value = CType(True, Object)
+                            prmHideRptRowDesc.Value = True
                         Else
-                            prmHideRptRowDesc.Value = CType(False, Object)
+                            prmHideRptRowDesc.Value = False
                         End If
-                        prmLoginID.Value = CType(LoginId, Object)
+                        prmLoginID.Value = LoginId
 
                         If Not clsExtended.gf_AuditTrialInsert("M_NTFS_Tranx_Main", _
                                                          "", _
@@ -1856,36 +1856,36 @@ Public Class clsAutomationNTFSTranx
             prmFin_NTFS_Tranx_Sub_CodeReturn = New SqlClient.SqlParameter("@Fin_Notes_Tranx_Sub_CodeReturn", SqlDbType.Int)
             cmdText = "Finproc_M_Notes_SubTranxInsert"
             prmFin_NTFS_Tranx_Sub_CodeReturn.Direction = ParameterDirection.Output
-            prmFin_NTFS_Tranx_Sub_CodeReturn.Value = CType("", Object)
+            prmFin_NTFS_Tranx_Sub_CodeReturn.Value = ""
 
-            prmFin_Notes_SubTranx_Code.Value = CType(0, Object)
+            prmFin_Notes_SubTranx_Code.Value = 0
 
             With dtblNTFSTranxSub
                 If .Rows.Count > 0 Then
                     For intRowNo = 0 To .Rows.Count - 1
-                        prmGroupCode.Value = CType(GroupId, Object)
-                        prmCode.Value = CType(clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Code")), Object)
-                        prmDescription.Value = CType(clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Description")), Object)
+                        prmGroupCode.Value = GroupId
+                        prmCode.Value = clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Code"))
+                        prmDescription.Value = clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Description"))
                         If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("IsAlternateText")) = "Yes" Then
-                            prmIsAlternateText.Value = CType(True, Object)
+                            prmIsAlternateText.Value = True
                         Else
-                            prmIsAlternateText.Value = CType(False, Object)
+                            prmIsAlternateText.Value = False
                         End If
-                        prmAlternateText.Value = CType(clsExtended.IsDBStrNull(.Rows(intRowNo).Item("AlternateText")), Object)
+                        prmAlternateText.Value = clsExtended.IsDBStrNull(.Rows(intRowNo).Item("AlternateText"))
                         ' This holds either the key found during validation or the key written
                         ' back by gf_SaveNTFSTranxMain.
-                        prmFin_Notes_MainTranx_Code.Value = CType(clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Fin_Notes_MainTranx_Code")), Object)
+                        prmFin_Notes_MainTranx_Code.Value = clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Fin_Notes_MainTranx_Code"))
                         If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("HideRptRow")) = "Yes" Then
-                            prmHideRptRow.Value = CType(True, Object)
+                            prmHideRptRow.Value = True
                         Else
-                            prmHideRptRow.Value = CType(False, Object)
+                            prmHideRptRow.Value = False
                         End If
                         If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("HideRptRowDesc")) = "Yes" Then
-                            prmHideRptRowDesc.Value = CType(True, Object)
+                            prmHideRptRowDesc.Value = True
                         Else
-                            prmHideRptRowDesc.Value = CType(False, Object)
+                            prmHideRptRowDesc.Value = False
                         End If
-                        prmLoginID.Value = CType(LoginId, Object)
+                        prmLoginID.Value = LoginId
 
                         If Not clsExtended.gf_AuditTrialInsert("M_NTFS_Tranx_Sub", _
                                                          "", _

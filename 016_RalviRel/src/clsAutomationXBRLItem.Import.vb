@@ -51,7 +51,7 @@ Partial Public Class clsAutomationXBRLItem
             strFunction = "0"
             ' arrayValue is declared As Object, so the IndexOf and & calls on it are late-bound
             ' and need Option Strict Off.
-            arrayValue = CType(txtDefaultLoc.Text.Trim, Object)
+            arrayValue = txtDefaultLoc.Text.Trim
 
             Dim strFilePath As String = ""
             ' The XBRL set code is read here, before gf_IntializeForm runs, and this same value is
@@ -84,7 +84,7 @@ Partial Public Class clsAutomationXBRLItem
             Dim intDotPosition As Integer = 0
             ' ".xls" is searched in any case. "C:\Map\Items" becomes "C:\Map\Items.xls",
             ' while "Items.xlsx" is left unchanged because it already contains ".xls".
-            intDotPosition = CType(arrayValue, Object).IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
+            intDotPosition = arrayValue.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intDotPosition = -1 Then
                 arrayValue = arrayValue & ".xls"
             End If
