@@ -39,7 +39,7 @@ Partial Public Class clsAutomationXBRLItem
         Dim lngCurrentNonCurrentLastRowNo, lngFunctionLastRowNo, lngNatureLastRowNo, lngOtherIncomeLastRowNo, lngOtherIncomeLossLastRowNo, lngCashFlowLastRowNo, lngSOCIELastRowNo,
             lngNotesLastRowNo As Integer
         Dim strCurrentNonCurrent, strFunction As String
-        Dim arrayValue As Object
+        Dim objDefaultLoc As Object
         Try
             objErrTb = New DataTable
             objSectionTb = New DataTable
@@ -49,9 +49,9 @@ Partial Public Class clsAutomationXBRLItem
             ' income statement reads the Nature sheet unless gf_IntializeForm sets them to "1".
             strCurrentNonCurrent = "0"
             strFunction = "0"
-            ' arrayValue is declared As Object, so the IndexOf and & calls on it are late-bound
+            ' objDefaultLoc is declared As Object, so the IndexOf and & calls on it are late-bound
             ' and need Option Strict Off.
-            arrayValue = txtDefaultLoc.Text.Trim
+            objDefaultLoc = txtDefaultLoc.Text.Trim
 
             Dim strFilePath As String = ""
             ' The XBRL set code is read here, before gf_IntializeForm runs, and this same value is
@@ -84,12 +84,12 @@ Partial Public Class clsAutomationXBRLItem
             Dim intDotPosition As Integer = 0
             ' ".xls" is searched in any case. "C:\Map\Items" becomes "C:\Map\Items.xls",
             ' while "Items.xlsx" is left unchanged because it already contains ".xls".
-            intDotPosition = arrayValue.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
+            intDotPosition = objDefaultLoc.IndexOf(".xls", StringComparison.OrdinalIgnoreCase)
             If intDotPosition = -1 Then
-                arrayValue = arrayValue & ".xls"
+                objDefaultLoc = objDefaultLoc & ".xls"
             End If
 
-            If gf_ValidateExcelFileIsOpen(arrayValue, strFilePath) = False Then
+            If gf_ValidateExcelFileIsOpen(objDefaultLoc, strFilePath) = False Then
                 gclsError.gf_ErrorHandler(strFilePath, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 Call gf_KillExcelProcess(objExcel, objWorkBk)
                 blnOpen = False
@@ -98,7 +98,7 @@ Partial Public Class clsAutomationXBRLItem
                 ' This stops other applications from sending their requests, such as opening a
                 ' file, into this Excel instance while it is being driven from code.
                 objExcel.IgnoreRemoteRequests = True
-                objWorkBk = objExcel.Workbooks.Open(CType(arrayValue, String))
+                objWorkBk = objExcel.Workbooks.Open(CType(objDefaultLoc, String))
             End If
 
             '**To check item "CurrentNonCurrent, Function, SOCI, SOCF, SOCIE, Notes" whether exists in file
@@ -278,7 +278,7 @@ Partial Public Class clsAutomationXBRLItem
             End If
 
             '####### Extract data from excel and Error Worksheet Validation  #######
-            pclsAutomationCOA.gf_DeleteErrorWs(objExcel, objWorkBk, objWorkSht, arrayValue, strErrorWsNme)
+            pclsAutomationCOA.gf_DeleteErrorWs(objExcel, objWorkBk, objWorkSht, objDefaultLoc, strErrorWsNme)
 
             ' From here on the sheets are read through gf_ExcelConnection and not through Interop.
             ' The later exits therefore do not need to release Excel again.
@@ -291,7 +291,7 @@ Partial Public Class clsAutomationXBRLItem
             '---- Check if Excel \wb format is correct: FinXBRLCodeMapping
             If chkBS.Checked = True Then
                 'FinXBRLCodeMapping Sheet(CurrentNonCurrent)
-                If pclsAutomationCOA.gf_ExcelConnection(arrayValue, _
+                If pclsAutomationCOA.gf_ExcelConnection(objDefaultLoc, _
                 IIf(strCurrentNonCurrent = "1", strAddXBRLCuNonCuName, strAddXBRLOLName) & "$", _
                 IIf(strCurrentNonCurrent = "1", objCurrentNonCurrentDS, objOtherIncomeDS), IIf(strCurrentNonCurrent = "1", lngCurrentNonCurrentLastRowNo, lngOtherIncomeLastRowNo), "J") = True Then
                     ' IIf evaluates both branches and returns Object. That is harmless here
@@ -318,7 +318,7 @@ Partial Public Class clsAutomationXBRLItem
             ' failure stops the import before any data validation runs.
             If chkIS.Checked = True Then
                 'FinXBRLMapping Sheet (Function, Nature)
-                If pclsAutomationCOA.gf_ExcelConnection(arrayValue, _
+                If pclsAutomationCOA.gf_ExcelConnection(objDefaultLoc, _
                 IIf(strFunction = "1", strAddXBRLFunctionName, strAddXBRLNatureName) & "$", _
                 IIf(strFunction = "1", objFunctionDS, objNatureDS), IIf(strFunction = "1", lngFunctionLastRowNo, lngNatureLastRowNo), "J") = True Then
                     If gf_ValidateExcelColumnName(IIf(strFunction = "1", objFunctionDS, objNatureDS)) = False Then
@@ -340,7 +340,7 @@ Partial Public Class clsAutomationXBRLItem
 
             'FinXBRLMapping Sheet(OtherIncomeLoss)
             If chkOCI.Checked = True Then
-                If pclsAutomationCOA.gf_ExcelConnection(arrayValue, _
+                If pclsAutomationCOA.gf_ExcelConnection(objDefaultLoc, _
                 strAddXBRLSOCIName & "$", objOtherIncomeLossDS, lngOtherIncomeLossLastRowNo, "J") = True Then
                     If gf_ValidateExcelColumnName(objOtherIncomeLossDS) = False Then
                         gclsError.gf_ErrorHandler("InvalidIncorrectFile", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
@@ -361,7 +361,7 @@ Partial Public Class clsAutomationXBRLItem
 
             'FinXBRLMapping Sheet(CashFlow)
             If chkCF.Checked = True Then
-                If pclsAutomationCOA.gf_ExcelConnection(arrayValue, _
+                If pclsAutomationCOA.gf_ExcelConnection(objDefaultLoc, _
                 strAddXBRLSOCFName & "$", objCashFlowDS, lngCashFlowLastRowNo, "J") = True Then
                     If gf_ValidateExcelColumnName(objCashFlowDS) = False Then
                         gclsError.gf_ErrorHandler("InvalidIncorrectFile", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
@@ -382,7 +382,7 @@ Partial Public Class clsAutomationXBRLItem
 
             'FinXBRLMapping Sheet(SOCIE)
             If chkSOCIE.Checked = True Then
-                If pclsAutomationCOA.gf_ExcelConnection(arrayValue, _
+                If pclsAutomationCOA.gf_ExcelConnection(objDefaultLoc, _
                 strAddXBRLSOCIEName & "$", objSOCIEDS, lngSOCIELastRowNo, "J") = True Then
                     If gf_ValidateExcelColumnName(objSOCIEDS) = False Then
                         gclsError.gf_ErrorHandler("InvalidIncorrectFile", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
@@ -403,7 +403,7 @@ Partial Public Class clsAutomationXBRLItem
 
             'FinXBRLMapping Sheet(Notes)
             If chkNTFS.Checked = True Then
-                If pclsAutomationCOA.gf_ExcelConnection(arrayValue, _
+                If pclsAutomationCOA.gf_ExcelConnection(objDefaultLoc, _
                 strAddXBRLNotesName & "$", objNotesDS, lngNotesLastRowNo, "J") = True Then
                     If gf_ValidateExcelColumnName(objNotesDS) = False Then
                         gclsError.gf_ErrorHandler("InvalidIncorrectFile", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
@@ -628,7 +628,7 @@ Partial Public Class clsAutomationXBRLItem
             ' nothing has touched the database at this point.
             If objErrTb.Rows.Count > 0 Then
                 'Call Export Error WB function
-                pclsAutomationEntReference.gf_ExportErrorWorkSheet(arrayValue, objErrTb, strErrorWsNme, strAddXBRLCuNonCuName)
+                pclsAutomationEntReference.gf_ExportErrorWorkSheet(objDefaultLoc, objErrTb, strErrorWsNme, strAddXBRLCuNonCuName)
 
                 gclsError.gf_ErrorHandler("Import failed. Please refer to """ & strErrorWsNme & """ worksheet for more information", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
@@ -717,7 +717,7 @@ Partial Public Class clsAutomationXBRLItem
             ' database is only written when both passes are clean.
             If objErrTb.Rows.Count > 0 Then
                 'Call Export Error WB function
-                pclsAutomationEntReference.gf_ExportErrorWorkSheet(arrayValue, objErrTb, strErrorWsNme, strAddXBRLCuNonCuName)
+                pclsAutomationEntReference.gf_ExportErrorWorkSheet(objDefaultLoc, objErrTb, strErrorWsNme, strAddXBRLCuNonCuName)
 
                 gclsError.gf_ErrorHandler("Import failed. Please refer to """ & strErrorWsNme & """ worksheet for more information", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
@@ -736,7 +736,7 @@ Partial Public Class clsAutomationXBRLItem
 
             ' The audit row is inserted inside the transaction, so a rolled-back import leaves no
             ' audit entry.
-            If gf_AuditTrialInsert(sFormName, arrayValue, "", "", "", "", "", "", "", "", "", "", "", "", "Import", True, "") = False Then
+            If gf_AuditTrialInsert(sFormName, objDefaultLoc, "", "", "", "", "", "", "", "", "", "", "", "", "Import", True, "") = False Then
                 gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 ProgressBar.Value = 0
                 gf_RollbackTrans()
