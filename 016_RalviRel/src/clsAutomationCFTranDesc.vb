@@ -193,7 +193,7 @@ Public Class clsAutomationCFTranDesc
             ' The file must not already be open in Excel before this method opens it through
             ' interop and later rewrites it.
             If FMergeBusiness.clsExtended.gf_ValidateExcelFileIsOpen(strFilePath, strError) = False Then
-                gclsError.gf_ErrorHandler(CType(strError, String), MessageBoxButtons.OK, MessageBoxIcon.Error, True)
+                gclsError.gf_ErrorHandler(strError, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                 FMergeBusiness.clsExtended.gf_KillExcelProcess(ExcelApp, ExcelWorkBook)
                 gf_ImportCFTranDesc = False
                 Exit Function
@@ -202,7 +202,7 @@ Public Class clsAutomationCFTranDesc
             ' Excel ignores DDE requests from other applications while this is set, so other
             ' programs cannot hand work to this automation instance.
             ExcelApp.IgnoreRemoteRequests = True
-            ExcelWorkBook = ExcelApp.Workbooks.Open(CType(strFilePath, String))
+            ExcelWorkBook = ExcelApp.Workbooks.Open(strFilePath)
             ' Matching is case-insensitive. On Exit For, ExcelWorksheet is left pointing at the
             ' matched sheet, which gf_FindLastRow then uses.
             For Each ExcelWorksheet In ExcelWorkBook.Worksheets
@@ -239,7 +239,7 @@ Public Class clsAutomationCFTranDesc
             System.Windows.Forms.Application.DoEvents()
 
             ' Import EXCEL data
-            If (pclsAutomationCOA.gf_ExcelConnection(strFilePath, CType(strAddCFDescName & "$", String), Ds, iLastRow, CType("H", String))) Then
+            If (pclsAutomationCOA.gf_ExcelConnection(strFilePath, strAddCFDescName & "$", Ds, iLastRow, "H")) Then
                 'check excel column name 
                 If Not gf_ValidateExcelColumnName(Ds) Then
                     gclsError.gf_ErrorHandler("InvalidIncorrectFile", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
@@ -337,7 +337,7 @@ Public Class clsAutomationCFTranDesc
                 clsConnection.gf_BeginTrans()
 
                 'add AuditTrial
-                If FMergeBusiness.clsExtended.gf_AuditTrialInsert(sFormName, strFilePath, "", "", "", "", "", "", "", "", "", "", "", "", CType("Import", String), True, "") = False Then
+                If FMergeBusiness.clsExtended.gf_AuditTrialInsert(sFormName, strFilePath, "", "", "", "", "", "", "", "", "", "", "", "", "Import", True, "") = False Then
                     gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                     ProgressBar.Value = 0
                     clsConnection.gf_RollbackTrans()
@@ -498,7 +498,7 @@ Public Class clsAutomationCFTranDesc
                         For iCntRow = 0 To .Rows.Count - 1
                             blnValidate = True
                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol1)).Length = 0 Then
-                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("A", String), CType(iCntRow + 1, String), CType(0, String), CType("Header", String), "", "")
+                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CType(iCntRow + 1, String), CType(0, String), "Header", "", "")
                                 pf_ImportCFExcelValidation = False
                                 blnValidate = False
                             End If
@@ -506,13 +506,13 @@ Public Class clsAutomationCFTranDesc
                                 ' Code rules: required, at most 6 characters, no leading space,
                                 ' and no space anywhere.
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol2)).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("B", String), CType(iCntRow + 1, String), CType(0, String), CType("Transaction Description Code", String), "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCntRow + 1, String), CType(0, String), "Transaction Description Code", "", "")
                                     pf_ImportCFExcelValidation = False
                                     blnValidate = False
                                 End If
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol2)) <> "" Then
                                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol2)).Length > 6 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("B", String), CType(iCntRow + 1, String), CType(2, String), CType("six (6)", String), "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCntRow + 1, String), CType(2, String), "six (6)", "", "")
                                         pf_ImportCFExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -523,13 +523,13 @@ Public Class clsAutomationCFTranDesc
                                         ' errors.
                                         sCellStartChar = .Rows(iCntRow).Item(strDSCol2).ToString.Substring(0, 1)
                                         If sCellStartChar = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("B", String), CType(iCntRow + 1, String), CType(4, String), CType("Transaction Description Code", String), "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCntRow + 1, String), CType(4, String), "Transaction Description Code", "", "")
                                             pf_ImportCFExcelValidation = False
                                             blnValidate = False
                                         Else
                                             sCellEndChar = .Rows(iCntRow).Item(strDSCol2).ToString
                                             If sCellEndChar.Contains(" ") Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("B", String), CType(iCntRow + 1, String), _
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCntRow + 1, String), _
                                                                                               CType(9, String), CType(FMergeBusiness.clsError.resourcesError.GetString("CodeWithSpace") _
                                                                                               , String), "", "")
                                                 pf_ImportCFExcelValidation = False
@@ -543,13 +543,13 @@ Public Class clsAutomationCFTranDesc
                                 ' both sit in the same block. Rules: required, at most 100
                                 ' characters, no leading or trailing space.
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol3)).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("C", String), CType(iCntRow + 1, String), CType(0, String), CType("Description", String), "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCntRow + 1, String), CType(0, String), "Description", "", "")
                                     pf_ImportCFExcelValidation = False
                                     blnValidate = False
                                 End If
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol3)) <> "" Then
                                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol3)).Length > 100 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("C", String), CType(iCntRow + 1, String), CType(2, String), CType("hundred (100)", String), "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCntRow + 1, String), CType(2, String), "hundred (100)", "", "")
                                         pf_ImportCFExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -557,7 +557,7 @@ Public Class clsAutomationCFTranDesc
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol3)).Length > 0 Then
                                     sCellStartChar = .Rows(iCntRow).Item(strDSCol3).ToString.Substring(0, 1)
                                     If sCellStartChar = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("C", String), CType(iCntRow + 1, String), CType(4, String), CType("Description", String), "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCntRow + 1, String), CType(4, String), "Description", "", "")
                                         pf_ImportCFExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -565,7 +565,7 @@ Public Class clsAutomationCFTranDesc
                                     ' last character, for example 4 for "Sales".
                                     sCellEndChar = .Rows(iCntRow).Item(strDSCol3).ToString.Substring(.Rows(iCntRow).Item(strDSCol3).ToString.Length - 1, 1)
                                     If sCellEndChar = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("C", String), CType(iCntRow + 1, String), CType(26, String), CType("Description", String), "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCntRow + 1, String), CType(26, String), "Description", "", "")
                                         ' Unlike the other errors, this one leaves blnValidate
                                         ' set, so the category checks below still run for the row.
                                         pf_ImportCFExcelValidation = False
@@ -623,16 +623,16 @@ Public Class clsAutomationCFTranDesc
 
                 ' Main Category Code
                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol4)).Length = 0 Then
-                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("D", String), CType(iRowIndex + 1, String), CType(0, String), _
-                                                                 CType("Cash flow main category code", String), "", "")
+                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CType(iRowIndex + 1, String), CType(0, String), _
+                                                                 "Cash flow main category code", "", "")
                     pf_ImportCFExcelValidationMainCatSubCat = False
                 End If
                 If Not FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol4)) = "" Then
                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol4)).Length > 0 Then
                         sCellStartChar = .Rows(iRowIndex).Item(strDSCol4).ToString.Substring(0, 1)
                         If sCellStartChar = " " Then
-                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("D", String), CType(iRowIndex + 1, String), CType(4, String), _
-                                                                        CType("Cash flow main category code", String), "", "")
+                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CType(iRowIndex + 1, String), CType(4, String), _
+                                                                        "Cash flow main category code", "", "")
                             pf_ImportCFExcelValidationMainCatSubCat = False
                         End If
                     End If
@@ -640,16 +640,16 @@ Public Class clsAutomationCFTranDesc
 
                 ' Main Category Desc
                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol5)).Length = 0 Then
-                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("E", String), CType(iRowIndex + 1, String), CType(0, String), _
-                                                                 CType("Cash flow main category description", String), "", "")
+                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CType(iRowIndex + 1, String), CType(0, String), _
+                                                                 "Cash flow main category description", "", "")
                     pf_ImportCFExcelValidationMainCatSubCat = False
                 End If
                 If Not FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol5)) = "" Then
                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol5)).Length > 0 Then
                         sCellStartChar = .Rows(iRowIndex).Item(strDSCol5).ToString.Substring(0, 1)
                         If sCellStartChar = " " Then
-                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("E", String), CType(iRowIndex + 1, String), CType(4, String), _
-                                                                        CType("Cash flow main category description", String), "", "")
+                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CType(iRowIndex + 1, String), CType(4, String), _
+                                                                        "Cash flow main category description", "", "")
                             pf_ImportCFExcelValidationMainCatSubCat = False
                         End If
                     End If
@@ -657,26 +657,26 @@ Public Class clsAutomationCFTranDesc
 
                 ' Sub Category 
                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol6)).Length = 0 Then
-                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("F", String), CType(iRowIndex + 1, String), CType(0, String), _
-                                                                 CType("Cash flow sub category code", String), "", "")
+                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", CType(iRowIndex + 1, String), CType(0, String), _
+                                                                 "Cash flow sub category code", "", "")
                     pf_ImportCFExcelValidationMainCatSubCat = False
                 End If
                 If Not FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol6)) = "" Then
                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol6)).Length > 10 Then
-                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("F", String), CType(iRowIndex + 1, String), CType(2, String), _
-                                                                     CType("ten (10)", String), "", "")
+                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", CType(iRowIndex + 1, String), CType(2, String), _
+                                                                     "ten (10)", "", "")
                         pf_ImportCFExcelValidationMainCatSubCat = False
                     End If
                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol6)).Length > 0 Then
                         sCellStartChar = .Rows(iRowIndex).Item(strDSCol6).ToString.Substring(0, 1)
                         If sCellStartChar = " " Then
-                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("F", String), CType(iRowIndex + 1, String), CType(4, String), _
-                                                                         CType("Cash flow main category code", String), "", "")
+                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", CType(iRowIndex + 1, String), CType(4, String), _
+                                                                         "Cash flow main category code", "", "")
                             pf_ImportCFExcelValidationMainCatSubCat = False
                         Else
                             sCellEndChar = .Rows(iRowIndex).Item(strDSCol6).ToString
                             If sCellEndChar.Contains(" ") Then
-                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("F", String), CType(iRowIndex + 1, String), _
+                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", CType(iRowIndex + 1, String), _
                                                                               CType(9, String), CType(FMergeBusiness.clsError.resourcesError.GetString("CodeWithSpace") _
                                                                               , String), "", "")
                                 pf_ImportCFExcelValidationMainCatSubCat = False
@@ -688,29 +688,29 @@ Public Class clsAutomationCFTranDesc
 
                 ' Sub Category Desc
                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol7)).Length = 0 Then
-                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("G", String), CType(iRowIndex + 1, String), CType(0, String), _
-                                                                 CType("Cash flow sub category description", String), "", "")
+                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CType(iRowIndex + 1, String), CType(0, String), _
+                                                                 "Cash flow sub category description", "", "")
                     pf_ImportCFExcelValidationMainCatSubCat = False
                 End If
                 If Not FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol7)) = "" Then
                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol7)).Length > 100 Then
-                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("G", String), CType(iRowIndex + 1, String), CType(2, String), _
-                                                                     CType("hundred (100)", String), "", "")
+                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CType(iRowIndex + 1, String), CType(2, String), _
+                                                                     "hundred (100)", "", "")
                         pf_ImportCFExcelValidationMainCatSubCat = False
                     End If
                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol7)).Length > 0 Then
                         sCellStartChar = .Rows(iRowIndex).Item(strDSCol7).ToString.Substring(0, 1)
                         If sCellStartChar = " " Then
-                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("G", String), CType(iRowIndex + 1, String), CType(4, String), _
-                                                                         CType("Cash flow sub category description", String), "", "")
+                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CType(iRowIndex + 1, String), CType(4, String), _
+                                                                         "Cash flow sub category description", "", "")
                             pf_ImportCFExcelValidationMainCatSubCat = False
                         End If
 
                         sCellEndChar = .Rows(iRowIndex).Item(strDSCol7).ToString.Substring( _
                             .Rows(iRowIndex).Item(strDSCol7).ToString.Length - 1, 1)
                         If sCellEndChar = " " Then
-                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("G", String), CType(iRowIndex + 1, String), CType(26, String), _
-                                                                         CType("Cash flow sub category description", String), "", "")
+                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CType(iRowIndex + 1, String), CType(26, String), _
+                                                                         "Cash flow sub category description", "", "")
                             pf_ImportCFExcelValidationMainCatSubCat = False
                         End If
 
@@ -765,10 +765,10 @@ Public Class clsAutomationCFTranDesc
                                 ' Column A is matched against M_CashFlow_Header.Description with
                                 ' no group filter. The resulting Fin_HeaderCode goes into
                                 ' sFinCFTranHead.
-                                If gf_ValidatedCF(CType(Trim(.Rows(iCnt).Item(strDSCol1)), String), CType("", String), 1, sFinCFTranHead, "") = False Then
+                                If gf_ValidatedCF(CType(Trim(.Rows(iCnt).Item(strDSCol1)), String), "", 1, sFinCFTranHead, "") = False Then
 
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("A", String), CType(iCnt + 1, String), CType(12, String), _
-                                                                                         CType("header", String), "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CType(iCnt + 1, String), CType(12, String), _
+                                                                                         "header", "", "")
                                     gf_ValidatedImportCFExcel = False
                                     blnValidate = False
 
@@ -783,8 +783,8 @@ Public Class clsAutomationCFTranDesc
                                     If sFinCFTranDesc = "" Then
                                         ' not exist in the system
                                         If gf_ValidatedCFDuplicate(CType(Trim(.Rows(iCnt).Item(strDSCol2)), String), CType(Trim(.Rows(iCnt).Item(strDSCol3)), String), "") Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("B", String), CType(iCnt + 1, String), CType(7, String), _
-                                                                                                  CType("cash flow transaction description", String), "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCnt + 1, String), CType(7, String), _
+                                                                                                  "cash flow transaction description", "", "")
                                             gf_ValidatedImportCFExcel = False
                                             blnValidate = False
                                         End If
@@ -794,8 +794,8 @@ Public Class clsAutomationCFTranDesc
                                     If sFinCFTranDesc = "" Then
                                         ' not exist in the system
                                         If gf_ValidatedCFTransDescDuplicate(CType(Trim(.Rows(iCnt).Item(strDSCol2)), String), CType(Trim(.Rows(iCnt).Item(strDSCol3)), String), "") Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("C", String), CType(iCnt + 1, String), CType(13, String), _
-                                                                                           CType("cash flow transaction", String), "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCnt + 1, String), CType(13, String), _
+                                                                                           "cash flow transaction", "", "")
                                             gf_ValidatedImportCFExcel = False
                                             blnValidate = False
                                         End If
@@ -816,8 +816,8 @@ Public Class clsAutomationCFTranDesc
                                             sCfTranDesc = sCfTranDesc.Replace("'", "''")
                                             dr = dtblCFTranDesc.Select("TransactionHeaderCode = '" & sCfTran & "' AND Description <> '" & sCfTranDesc & "'")
                                             If dr.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("B", String), CType(iCnt + 1, String), CType(11, String), _
-                                                                                               CType("cash flow transaction description", String), strAddCFDescName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCnt + 1, String), CType(11, String), _
+                                                                                               "cash flow transaction description", strAddCFDescName, "")
                                                 gf_ValidatedImportCFExcel = False
                                                 blnValidate = False
                                             End If
@@ -837,8 +837,8 @@ Public Class clsAutomationCFTranDesc
                                                                                        sCfTranDescUpdate & "'")
 
                                             If drCFTranHead.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("C", String), CType(iCnt + 1, String), CType(14, String), _
-                                                                                                CType("cash flow transaction", String), strAddCFDescName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCnt + 1, String), CType(14, String), _
+                                                                                                "cash flow transaction", strAddCFDescName, "")
                                                 gf_ValidatedImportCFExcel = False
                                                 blnValidate = False
                                             End If
@@ -883,7 +883,7 @@ Public Class clsAutomationCFTranDesc
                                         If Not gf_ValidatedIntercoCFSetting(CType(Trim(.Rows(iCnt).Item(strDSCol8)), String), 0, sIntercoCFSetting) Then
                                             Dim sReturnMsg As String = ""
                                             If Not gf_ValidatedIntercoCFSetting(CType(Trim(.Rows(iCnt).Item(strDSCol8)), String), 1, sReturnMsg) Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("H", String), CType(iCnt + 1, String), _
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", CType(iCnt + 1, String), _
                                                                                          CType(9, String), sReturnMsg, "", "")
                                                 gf_ValidatedImportCFExcel = False
                                                 blnValidate = False
@@ -909,8 +909,8 @@ Public Class clsAutomationCFTranDesc
                                             drIntercoCF = dtblCFTranDesc.Select("TransactionHeaderCode = '" & sCfTran & "' AND Description = '" & sCfTranDesc & "'" _
                                                                                  & " AND IntercoCFSetting <> '" & sIntercoCFSetting & "'")
                                             If drIntercoCF.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("H", String), CType(iCnt + 1, String), CType(20, String), _
-                                                                                               CType("", String), strAddCFDescName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", CType(iCnt + 1, String), CType(20, String), _
+                                                                                               "", strAddCFDescName, "")
                                                 gf_ValidatedImportCFExcel = False
                                                 blnValidate = False
                                             End If
@@ -945,10 +945,10 @@ Public Class clsAutomationCFTranDesc
                                         drNewRow("IntercoCFSetting") = sIntercoCFSetting
                                         dtblCFTranDesc.Rows.Add(drNewRow)
                                     Else
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("F", String), CType(iCnt + 1, String), CType(9, String), _
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", CType(iCnt + 1, String), CType(9, String), _
                                                                                        CType(FMergeBusiness.clsError.resourcesError.GetString("InvalidRedundantSubCat"), String), "", "")
 
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("G", String), CType(iCnt + 1, String), CType(9, String), _
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CType(iCnt + 1, String), CType(9, String), _
                                                                                        CType(FMergeBusiness.clsError.resourcesError.GetString("InvalidRedundantSubCat"), String), "", "")
 
                                         gf_ValidatedImportCFExcel = False
@@ -986,12 +986,12 @@ Public Class clsAutomationCFTranDesc
 
             If Not gf_ValidatedCFMainCatCode(CType(Trim(dt.Rows(iRowIndex).Item(strDSCol4)), String), CType(Trim(dt.Rows(iRowIndex).Item(strDSCol5)), String), _
                                              sFinMainCategoryCode, "") Then
-                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("D", String), CType(iRowIndex + 1, String), CType(12, String), CType("cash flow main category", String), "", "")
+                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CType(iRowIndex + 1, String), CType(12, String), "cash flow main category", "", "")
                 gf_ValidatedImportCFExcelMainCatSubCat = False
             End If
             If Not (sFinMainCategoryCode = "") Then
                 If Not gf_ValidatedCFMainCat2345(CType(Trim(dt.Rows(iRowIndex).Item(strDSCol4)), String), CType(Trim(dt.Rows(iRowIndex).Item(strDSCol5)), String), "") Then
-                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, CType("D", String), CType(iRowIndex + 1, String), CType(29, String), "", "", "")
+                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CType(iRowIndex + 1, String), CType(29, String), "", "", "")
                     gf_ValidatedImportCFExcelMainCatSubCat = False
                 End If
             End If
@@ -1036,7 +1036,7 @@ Public Class clsAutomationCFTranDesc
                     If pclsAutomationCOA.gf_ValidatedCFSubCatDuplicated(sSubCode, sSubDesc, "") Then
                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, _
                                                                          strColumnSubCatIndex, CType(iRow + 1, String), _
-                                                                         CType(7, String), CType("cash flow sub category", String), _
+                                                                         CType(7, String), "cash flow sub category", _
                                                                          sOrWorksheetName, "")
                         gf_ValidateSubCategory = False
                         blnValidate = False
@@ -1049,7 +1049,7 @@ Public Class clsAutomationCFTranDesc
                     If pclsAutomationCOA.gf_ValidatedCFSubCatDescDuplicated(sSubCode, sSubDesc, "") Then
                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, _
                                                                          strColumnSubCatIndex, CType(iRow + 1, String), _
-                                                                         CType(13, String), CType("cash flow sub category", String), _
+                                                                         CType(13, String), "cash flow sub category", _
                                                                          sOrWorksheetName, "")
                         gf_ValidateSubCategory = False
                         blnValidate = False
@@ -1068,7 +1068,7 @@ Public Class clsAutomationCFTranDesc
                         If drNewSubCategory.Length > 0 Then
                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, _
                                                                         strColumnSubCatIndex, CType(iRow + 1, String), _
-                                                                        CType(11, String), CType("cash flow sub category", String), _
+                                                                        CType(11, String), "cash flow sub category", _
                                                                         sOrWorksheetName, "")
                             gf_ValidateSubCategory = False
                             blnValidate = False
@@ -1089,7 +1089,7 @@ Public Class clsAutomationCFTranDesc
                         If drSubCategory.Length > 0 Then
                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, _
                                                                                  strColumnSubCatIndex, CType(iRow + 1, String), _
-                                                                                 CType(14, String), CType("cash flow sub category", String), _
+                                                                                 CType(14, String), "cash flow sub category", _
                                                                                  sOrWorksheetName, "")
                             gf_ValidateSubCategory = False
                             blnValidate = False
@@ -1104,7 +1104,7 @@ Public Class clsAutomationCFTranDesc
                                                       sMainDesc, sFinSubCategoryCode, "") = False Then
                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, _
                                                                          strColumnSubCatIndex, CType(iRow + 1, String), _
-                                                                         CType(10, String), CType("cash flow sub category", String), _
+                                                                         CType(10, String), "cash flow sub category", _
                                                                          sOrWorksheetName, "")
                         gf_ValidateSubCategory = False
                         blnValidate = False
@@ -1701,7 +1701,7 @@ Public Class clsAutomationCFTranDesc
 
             'add AuditTrial
             If Not FMergeBusiness.clsExtended.gf_AuditTrialInsert(sFormName, sExportPath _
-                                                                  , sReportFileName, CType("", String), CType("", String), CType("", String), CType("", String), CType("", String), CType("", String), CType("", String), CType("", String), CType("", String), CType("", String), CType("", String), CType("Export", String), CType(False, Boolean), CType("", String)) Then
+                                                                  , sReportFileName, "", "", "", "", "", "", "", "", "", "", "", "Export", CType(False, Boolean), "") Then
 
                 gf_ExportTemplate = False
                 Exit Function

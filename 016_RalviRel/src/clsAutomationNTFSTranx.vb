@@ -147,7 +147,7 @@ Public Class clsAutomationNTFSTranx
             Application.DoEvents()
 
             '---------- Retrieve Excel Data To Dataset ----------
-            If pclsAutomationCOA.gf_ExcelConnection(strDefaultLoc, (strAddNTFSTranxName & CType("$", String)), objUploadDs, intLastRow, "L") Then
+            If pclsAutomationCOA.gf_ExcelConnection(strDefaultLoc, (strAddNTFSTranxName & "$"), objUploadDs, intLastRow, "L") Then
 
                 ' The read range ends at column "L", which gives the twelve columns (indexes 0 to
                 ' 11) whose captions are checked here. No Excel cleanup is needed on this path
@@ -1957,9 +1957,9 @@ Public Class clsAutomationNTFSTranx
             If chkDefaultName.Checked = True Or txtFileName.Text.Trim = "" Then
                 strYear = clsData.CurrentPeriod
                 If strYear.Length = 1 Then
-                    strYear = CType("0" & strYear, String)
+                    strYear = "0" & strYear
                 End If
-                outputReportName = CType("NTFS_Tranx_AutomationTemplate_" & clsData.GroupName & "_" & clsData.CurrentYear & "_" & strYear, String)
+                outputReportName = "NTFS_Tranx_AutomationTemplate_" & clsData.GroupName & "_" & clsData.CurrentYear & "_" & strYear
             Else
                 outputReportName = txtFileName.Text.Trim
             End If
@@ -1967,7 +1967,7 @@ Public Class clsAutomationNTFSTranx
             ' Characters not allowed in a file name are replaced before the existence check, so
             ' the check and the written file use the same name.
             FMergeBusiness.clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(outputReportName)
-            If System.IO.File.Exists(exportPath & CType("\", String) & outputReportName & CType(".xls", String)) = True Then
+            If System.IO.File.Exists(exportPath & "\" & outputReportName & ".xls") = True Then
                 result = gclsError.gf_DialogResult("OverWriteExcel")
                 If result <> Windows.Forms.DialogResult.Yes Then
                     gclsError.gf_ErrorHandler("NoOverWriteExcel", MessageBoxButtons.OK, MessageBoxIcon.Information, False)
@@ -1986,15 +1986,15 @@ Public Class clsAutomationNTFSTranx
                 Exit Function
             End If
 
-            Dim strUnderlineItemProcess As String = CType("", String)
+            Dim strUnderlineItemProcess As String = ""
 
             rptViewer = New Microsoft.Reporting.WinForms.ReportViewer
 
-            reportName = CType("NTFSTransactionAutomation.rdlc", String)
-            dataProgramProviderName = CType("DS_Temp_Rpt_QuanliyingSummary", String)
-            dataSourceName = CType("NTFSAutomation", String)
+            reportName = "NTFSTransactionAutomation.rdlc"
+            dataProgramProviderName = "DS_Temp_Rpt_QuanliyingSummary"
+            dataSourceName = "NTFSAutomation"
 
-            Dim strTableix As String = CType("ABC", String)
+            Dim strTableix As String = "ABC"
 
             Call pclsConvertingRuleSetupBatch.gf_ExecuteExcel(True, rptViewer, lDSExport, dataSourceName, dataProgramProviderName, reportName, outputReportName, strTableix, strUnderlineItemProcess, exportPath, "")
 
