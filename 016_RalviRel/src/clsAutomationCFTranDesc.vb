@@ -1521,18 +1521,18 @@ Public Class clsAutomationCFTranDesc
                         prmGroupCode.Value = sGroupCode
                         prmTransactionHeaderCode.Value = FMergeBusiness.clsExtended.IsDBStrNull(dt.Rows(iCount).Item("TransactionHeaderCode"))
                         prmDescription.Value = FMergeBusiness.clsExtended.IsDBStrNull(drCFTran(0).Item("Description"))
-                        prmShow.Value = CType(1, Integer) 'Set to True
+                        prmShow.Value = 1 'Set to True
                         prmFin_HeaderCode.Value = FMergeBusiness.clsExtended.IsDBNumberNull(drCFTran(0).Item("Fin_HeaderCode"))
                         prmLoginId.Value = clsData.LoginId
                         prmIntercoCFSetting.Value = FMergeBusiness.clsExtended.IsDBNumberNull(drCFTran(0).Item("IntercoCFSetting"))
 
                         If sOtherGroupFileCode = "" Then
-                            If FMergeBusiness.clsExtended.gf_AuditTrialInsert(CStr("M_TransactionHeader"), CStr(""), CStr(""), CStr(""), prmTransactionHeaderCode.Value, CStr(""), CStr(""), CStr(""), CStr(""), CStr(""), CStr(""), CStr(""), CStr(""), sLogDesc2, sLogAction, True, CStr("")) = False Then
+                            If FMergeBusiness.clsExtended.gf_AuditTrialInsert("M_TransactionHeader", "", "", "", prmTransactionHeaderCode.Value, "", "", "", "", "", "", "", "", sLogDesc2, sLogAction, True, "") = False Then
                                 gf_SaveCFTranHeader = False
                                 Exit Function
                             End If
                         Else
-                            If FMergeBusiness.clsExtended.gf_AuditTrialOtherGroupFileInsert(CStr("M_TransactionHeader"), CStr(""), CStr(""), CStr(""), prmTransactionHeaderCode.Value, CStr(""), CStr(""), CStr(""), CStr(""), CStr(""), CStr(""), CStr(""), CStr(""), sLogDesc2, sLogAction, True, sOtherGroupFileCode) = False Then
+                            If FMergeBusiness.clsExtended.gf_AuditTrialOtherGroupFileInsert("M_TransactionHeader", "", "", "", prmTransactionHeaderCode.Value, "", "", "", "", "", "", "", "", sLogDesc2, sLogAction, True, sOtherGroupFileCode) = False Then
                                 gf_SaveCFTranHeader = False
                                 Exit Function
                             End If
@@ -1701,7 +1701,7 @@ Public Class clsAutomationCFTranDesc
 
             'add AuditTrial
             If Not FMergeBusiness.clsExtended.gf_AuditTrialInsert(sFormName, sExportPath _
-                                                                  , sReportFileName, "", "", "", "", "", "", "", "", "", "", "", "Export", CType(False, Boolean), "") Then
+                                                                  , sReportFileName, "", "", "", "", "", "", "", "", "", "", "", "Export", False, "") Then
 
                 gf_ExportTemplate = False
                 Exit Function

@@ -147,7 +147,7 @@ Partial Public Class clsAutomationDEETemptSetup
             gf_ValidateBatchProcessUserSecurities = True
 
             'To check whether the user is allowed to access the batch process form
-            gf_ValidateBatchProcessUserSecurities = gf_ValidateAllowProcessForm(CStr("ImpExpDataExtTool"), CStr(UserGroupId))
+            gf_ValidateBatchProcessUserSecurities = gf_ValidateAllowProcessForm("ImpExpDataExtTool", CStr(UserGroupId))
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)

@@ -1461,7 +1461,7 @@ Public Class clsAutomationNTFSSubGroupNature
                 strStoredProcedure = "Finproc_M_NotesV2_SubGroupExport_Nature_MainInsert"
                 pSQLParam_Fin_Notes_Export_Nature_Code.Direction = ParameterDirection.Output
                 pSQLParam_Fin_Notes_Export_Nature_Code.Value = ""
-                pSQLParam_Fin_Notes_Export_Nature_Code.Value = CInt(0)
+                pSQLParam_Fin_Notes_Export_Nature_Code.Value = 0
                 strActionCommand = "Insert"
             Else
                 ' The stored code is read before the update so the audit remark can record a
@@ -1589,7 +1589,7 @@ Public Class clsAutomationNTFSSubGroupNature
             pSQLParam_blnAll = New SqlParameter("@bAll", SqlDbType.Bit)
 
             pSQLParam_Fin_Notes_Export_Nature_Code.Value = sFinCode
-            pSQLParam_Fin_Notes_Code.Value = CInt(0)
+            pSQLParam_Fin_Notes_Code.Value = 0
             pSQLParam_blnAll.Value = bAll
             clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, strStoredProcedure, pSQLParam_Fin_Notes_Export_Nature_Code, _
                                                     pSQLParam_Fin_Notes_Code, pSQLParam_blnAll)
