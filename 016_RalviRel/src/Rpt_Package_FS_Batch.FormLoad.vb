@@ -184,7 +184,7 @@ Partial Public Class Rpt_Package_FS_Batch
             lngSQLCODE = pclsRptPackageFSBatch.gf_RetrieveDeleteRecord(.Text)
             ' A zero code means no record was found, so the method exits before the wait cursor
             ' and progress thread start.
-            If lngSQLCODE = 0 Then Exit Sub
+            If lngSQLCODE = RecordState.NoRecord Then Exit Sub
 
             objThread = New Threading.Thread(AddressOf BackgroundProcessBar)
             Me.Cursor = Cursors.WaitCursor

@@ -76,7 +76,7 @@ Public Class Rpt_Package_GLTranx_Batch
         intDeleteRecordStatus = pclsRptPackageGLTranxBatch.gf_RetrieveDeleteRecord(cboBatch.Text)
         ' A status of 0 from gf_RetrieveDeleteRecord means there is nothing to delete, so no
         ' splash is started.
-        If intDeleteRecordStatus = 0 Then Exit Sub
+        If intDeleteRecordStatus = RecordState.NoRecord Then Exit Sub
         Dim splashThreads As System.Threading.Thread = Nothing
         ' The progress bar runs on a background thread, so it never keeps the process alive. It is
         ' stopped through SplashFrom.LoadingCircle1 in Finally.

@@ -72,7 +72,7 @@ Public Class Rpt_Package_NTFS_Batch
         lngStatus = pclsRptPackageNTFSBatch.gf_RetrieveDeleteRecord(cboBatch.Text)
 
         ' A status of 0 stops before the spinner thread is started.
-        If lngStatus = 0 Then
+        If lngStatus = RecordState.NoRecord Then
             Return
         End If
 

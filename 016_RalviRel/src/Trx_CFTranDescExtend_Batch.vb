@@ -63,7 +63,7 @@ Public Class Trx_CFTranDescExtend_Batch
 
         Dim intDirty As Integer = pclsTrxCFTranDescExtendBatch.gf_RetrieveDeleteRecord(cboBatch.Text)
 
-        If intDirty = 0 Then
+        If intDirty = RecordState.NoRecord Then
             Exit Sub
         End If
 

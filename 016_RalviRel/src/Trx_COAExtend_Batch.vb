@@ -73,7 +73,7 @@ Public Class Trx_COAExtend_Batch
         Else
             lngReturn = pclsTrxCOAExtendBatch.gf_RetrieveDeleteRecord(Me.cboBatch.Text)
             ' A return of 0 means there is nothing to delete, and no progress thread is started.
-            If lngReturn = 0 Then Exit Sub
+            If lngReturn = RecordState.NoRecord Then Exit Sub
             th = Nothing
 
             th = New Thread(AddressOf BackgroundProcessBar)

@@ -369,7 +369,7 @@ Public Class clsConvertingRuleSetupBatch
             iDelete = gf_RetrieveDeleteRecord(cboBatch.Text)
 
             ' The "Delete" audit entry is written only when the batch already existed.
-            If iDelete = 1 Then
+            If iDelete = RecordState.HasRecord Then
                 If clsExtended.gf_AuditTrialInsert(sFormName,
                                                    "",
                                                    "",

@@ -552,7 +552,7 @@ Quit:
 
             ' The existence check must run before the delete at 507, otherwise the count would
             ' always be 0 and the Delete audit would never be written.
-            If gf_RetrieveDeleteRecord(strBatchName) = 1 Then
+            If gf_RetrieveDeleteRecord(strBatchName) = RecordState.HasRecord Then
                 If gf_AuditTrialInsert(sFormName, "", "", "", "", _
                      strBatchName, "", "", "", "", _
                      "", "", "", "", "Delete", True, "") = False Then

@@ -329,7 +329,7 @@ Public Class clsRptPackageNTFSBatch
 
             ' The existence check must run before the delete, otherwise the Delete audit would never
             ' be written.
-            If gf_RetrieveDeleteRecord(strBatchName) = 1 Then
+            If gf_RetrieveDeleteRecord(strBatchName) = RecordState.HasRecord Then
                 If gf_AuditTrialInsert(sFormName, "", "", "", "", _
                      strBatchName, "", "", "", "", _
                      "", "", "", "", "Delete", True, "") = False Then

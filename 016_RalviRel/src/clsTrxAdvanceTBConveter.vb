@@ -419,7 +419,7 @@ Public Class clsTrxAdvanceTBConveter : Inherits clsData
             ParamBatchName.Value = cboBatch.Text
             ParamsFormName.Value = sFormName
 
-            If gf_RetrieveDeleteRecord(cboBatch.Text, sFormName) = 1 Then
+            If gf_RetrieveDeleteRecord(cboBatch.Text, sFormName) = RecordState.HasRecord Then
 
                 If clsExtended.gf_AuditTrialInsert(sFormName, "", "", "", "", cboBatch.Text, "", "", "", "", "", "", "", "", "Delete", True, "") = False Then
                     clsConnection.gf_RollbackTrans()

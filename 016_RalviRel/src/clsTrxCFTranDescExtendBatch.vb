@@ -284,7 +284,7 @@ Public Class clsTrxCFTranDescExtendBatch
 
             ' The existence check comes before the delete procedure, so a Delete audit entry is
             ' written only when a batch of this name was already stored for the group.
-            If gf_RetrieveDeleteRecord(strBatchName) = 1 Then
+            If gf_RetrieveDeleteRecord(strBatchName) = RecordState.HasRecord Then
                 If Not gf_AuditTrialInsert(sFormName, "", "", "", "", strBatchName, "", "", "", "", "", "", "", "", "Delete", True) Then
                     Call gf_RollbackTrans()
                     Return False
