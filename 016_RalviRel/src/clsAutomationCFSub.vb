@@ -407,7 +407,7 @@ Public Class clsAutomationCFSub
                                 ' + 1) and a numeric code that ps_ImportCOAExcelValidation turns
                                 ' into the message.
                                 pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", _
-                                                      lRow + 1, 0, _
+                                                      lRow + 1, enumCOAValidation.IsMissing, _
                                                       "Cash flow main category code", "", "")
                                 pf_ImportCFExcelValidation = False
                                 blnProcess = False
@@ -419,7 +419,7 @@ Public Class clsAutomationCFSub
                                     ' Only a leading space is checked for the main category code.
                                     If strFirstChar = " " Then
                                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", _
-                                                                                      lRow + 1, 4, _
+                                                                                      lRow + 1, enumCOAValidation.DectectSpacePrefix, _
                                                                                       "Cash flow main category code", "", "")
                                         pf_ImportCFExcelValidation = False
                                         blnProcess = False
@@ -430,7 +430,7 @@ Public Class clsAutomationCFSub
                             ' Main Category Desc
                             If IsDBStrNull(.Rows(lRow).Item("MainCategoryDesc")).Length = 0 Then
                                 pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", _
-                                                      lRow + 1, 0, _
+                                                      lRow + 1, enumCOAValidation.IsMissing, _
                                                       "Cash flow main category description", "", "")
                                 pf_ImportCFExcelValidation = False
                                 blnProcess = False
@@ -441,7 +441,7 @@ Public Class clsAutomationCFSub
                                     strFirstChar = .Rows(lRow).Item("MainCategoryDesc").ToString.Substring(0, 1)
                                     If strFirstChar = " " Then
                                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", _
-                                                                                      lRow + 1, 4, _
+                                                                                      lRow + 1, enumCOAValidation.DectectSpacePrefix, _
                                                                                       "Cash flow main category description", "", "")
                                         pf_ImportCFExcelValidation = False
                                         blnProcess = False
@@ -456,7 +456,7 @@ Public Class clsAutomationCFSub
                                 ' Sub Category Code
                                 If IsDBStrNull(.Rows(lRow).Item("SubCategoryCode")).Length = 0 Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", _
-                                                                                  lRow + 1, 0, _
+                                                                                  lRow + 1, enumCOAValidation.IsMissing, _
                                                                                   "Cash flow sub category code", "", "")
                                     pf_ImportCFExcelValidation = False
                                 End If
@@ -466,7 +466,7 @@ Public Class clsAutomationCFSub
                                     ' has 11 characters and fails.
                                     If IsDBStrNull(.Rows(lRow).Item("SubCategoryCode")).Length > 10 Then
                                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", _
-                                                                                      lRow + 1, 2, _
+                                                                                      lRow + 1, enumCOAValidation.MaxNoFigures, _
                                                                                       "ten (10)", "", "")
                                         pf_ImportCFExcelValidation = False
                                     End If
@@ -475,7 +475,7 @@ Public Class clsAutomationCFSub
                                         strSCFirstChar = .Rows(lRow).Item("SubCategoryCode").ToString.Substring(0, 1)
                                         If strSCFirstChar = " " Then
                                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", _
-                                                                                         lRow + 1, 4, _
+                                                                                         lRow + 1, enumCOAValidation.DectectSpacePrefix, _
                                                                                          "Cash flow sub category code", "", "")
                                             pf_ImportCFExcelValidation = False
                                         Else
@@ -497,7 +497,7 @@ Public Class clsAutomationCFSub
                                 ' Sub Category Desc
                                 If IsDBStrNull(.Rows(lRow).Item("SubCategoryDesc")).Length = 0 Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", _
-                                                                                  lRow + 1, 0, _
+                                                                                  lRow + 1, enumCOAValidation.IsMissing, _
                                                                                   "Cash flow sub category description", "", "")
                                     pf_ImportCFExcelValidation = False
                                 End If
@@ -506,7 +506,7 @@ Public Class clsAutomationCFSub
                                     ' Descriptions longer than 100 characters are rejected.
                                     If IsDBStrNull(.Rows(lRow).Item("SubCategoryDesc")).Length > 100 Then
                                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", _
-                                                                                      lRow + 1, 2, _
+                                                                                      lRow + 1, enumCOAValidation.MaxNoFigures, _
                                                                                       "hundred (100)", "", "")
                                         pf_ImportCFExcelValidation = False
                                     End If
@@ -515,7 +515,7 @@ Public Class clsAutomationCFSub
                                         strSDFirstChar = .Rows(lRow).Item("SubCategoryDesc").ToString.Substring(0, 1)
                                         If strSDFirstChar = " " Then
                                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", _
-                                                                                         lRow + 1, 4, _
+                                                                                         lRow + 1, enumCOAValidation.DectectSpacePrefix, _
                                                                                          "Cash flow sub category description", "", "")
                                             pf_ImportCFExcelValidation = False
                                         End If
@@ -526,7 +526,7 @@ Public Class clsAutomationCFSub
                                         strSDSecondChar = .Rows(lRow).Item("SubCategoryDesc").ToString.Substring(.Rows(lRow).Item("SubCategoryDesc").ToString.Length - 1, 1)
                                         If strSDSecondChar = " " Then
                                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", _
-                                                                                         lRow + 1, 26, _
+                                                                                         lRow + 1, enumCOAValidation.DectectSpacePostfix, _
                                                                                          "Cash flow sub category description", "", "")
                                             pf_ImportCFExcelValidation = False
                                         End If
@@ -579,7 +579,7 @@ Public Class clsAutomationCFSub
                                 ' Check validation data from clsAutomationCFTranDesc
                                 If pclsAutomationCFTranDesc.gf_ValidatedCFMainCatCode(Trim(.Rows(lRow).Item("MainCategoryCode")), Trim(.Rows(lRow).Item("MainCategoryDesc")), strMainCategoryCodefound, "") = False Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", _
-                                                                                      lRow + 1, 12, _
+                                                                                      lRow + 1, enumCOAValidation.RECORDNOTEXISTS_BUTSAMEDESC, _
                                                                                       "cash flow main category", "", "")
                                     gf_ValidatedImportCFExcel = False
                                     blnProcess = False
@@ -591,7 +591,7 @@ Public Class clsAutomationCFSub
                                     ' failure case.
                                     If pclsAutomationCOA.gf_ValidatedCFSubCat(Trim(.Rows(lRow).Item("SubCategoryCode")), Trim(.Rows(lRow).Item("SubCategoryDesc")), strSubCategoryCodefound, "") = True Then
                                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", _
-                                                                                      lRow + 1, 8, _
+                                                                                      lRow + 1, enumCOAValidation.INSERTPROCESSFAIL, _
                                                                                       "cash flow sub category", "", "")
                                         gf_ValidatedImportCFExcel = False
                                         blnProcess = False
@@ -606,7 +606,7 @@ Public Class clsAutomationCFSub
                                     If strSubCategoryCodefound = "" Then
                                         If pclsAutomationCOA.gf_ValidatedCFSubCatDuplicated(Trim(.Rows(lRow).Item("SubCategoryCode")), Trim(.Rows(lRow).Item("SubCategoryDesc")), "") = True Then
                                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", _
-                                                                                          lRow + 1, 7, _
+                                                                                          lRow + 1, enumCOAValidation.UPDATEPROCESS, _
                                                                                           "cash flow sub category", strAddCFSubCatName, "")
                                             gf_ValidatedImportCFExcel = False
                                             blnProcess = False
@@ -618,7 +618,7 @@ Public Class clsAutomationCFSub
                                     If strSubCategoryCodefound = "" Then
                                         If pclsAutomationCOA.gf_ValidatedCFSubCatDescDuplicated(Trim(.Rows(lRow).Item("SubCategoryCode")), Trim(.Rows(lRow).Item("SubCategoryDesc")), "") = True Then
                                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", _
-                                                                                          lRow + 1, 13, _
+                                                                                          lRow + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, _
                                                                                           "cash flow sub category", strAddCFSubCatName, "")
                                             gf_ValidatedImportCFExcel = False
                                             blnProcess = False
@@ -646,7 +646,7 @@ Public Class clsAutomationCFSub
                                             drSC = dtblSubCategory.Select("SubCategoryCode = '" & strCheckDBSCCode & "' AND Description <> '" & strCheckDBSCDesc & "'")
                                             If drSC.Length > 0 Then
                                                 pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", _
-                                                                     lRow + 1, 11, _
+                                                                     lRow + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, _
                                                                         "cash flow sub category", strAddCFSubCatName, "")
                                                 gf_ValidatedImportCFExcel = False
                                                 blnProcess = False
@@ -669,7 +669,7 @@ Public Class clsAutomationCFSub
                                             drSCDesc = dtblSubCategory.Select("SubCategoryCode <> '" & strCheckExcelSCDesc & "' AND Description = '" & strTempSCDesc & "'")
                                             If drSCDesc.Length > 0 Then
                                                 pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", _
-                                                                     lRow + 1, 14, _
+                                                                     lRow + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, _
                                                                         "cash flow sub category", strAddCFSubCatName, "")
                                                 gf_ValidatedImportCFExcel = False
                                                 blnProcess = False

@@ -498,7 +498,7 @@ Public Class clsAutomationCFTranDesc
                         For iCntRow = 0 To .Rows.Count - 1
                             blnValidate = True
                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol1)).Length = 0 Then
-                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CType(iCntRow + 1, String), CType(0, String), "Header", "", "")
+                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CType(iCntRow + 1, String), CType(enumCOAValidation.IsMissing, String), "Header", "", "")
                                 pf_ImportCFExcelValidation = False
                                 blnValidate = False
                             End If
@@ -506,13 +506,13 @@ Public Class clsAutomationCFTranDesc
                                 ' Code rules: required, at most 6 characters, no leading space,
                                 ' and no space anywhere.
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol2)).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCntRow + 1, String), CType(0, String), "Transaction Description Code", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCntRow + 1, String), CType(enumCOAValidation.IsMissing, String), "Transaction Description Code", "", "")
                                     pf_ImportCFExcelValidation = False
                                     blnValidate = False
                                 End If
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol2)) <> "" Then
                                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol2)).Length > 6 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCntRow + 1, String), CType(2, String), "six (6)", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCntRow + 1, String), CType(enumCOAValidation.MaxNoFigures, String), "six (6)", "", "")
                                         pf_ImportCFExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -523,7 +523,7 @@ Public Class clsAutomationCFTranDesc
                                         ' errors.
                                         sCellStartChar = .Rows(iCntRow).Item(strDSCol2).ToString.Substring(0, 1)
                                         If sCellStartChar = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCntRow + 1, String), CType(4, String), "Transaction Description Code", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCntRow + 1, String), CType(enumCOAValidation.DectectSpacePrefix, String), "Transaction Description Code", "", "")
                                             pf_ImportCFExcelValidation = False
                                             blnValidate = False
                                         Else
@@ -543,13 +543,13 @@ Public Class clsAutomationCFTranDesc
                                 ' both sit in the same block. Rules: required, at most 100
                                 ' characters, no leading or trailing space.
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol3)).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCntRow + 1, String), CType(0, String), "Description", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCntRow + 1, String), CType(enumCOAValidation.IsMissing, String), "Description", "", "")
                                     pf_ImportCFExcelValidation = False
                                     blnValidate = False
                                 End If
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol3)) <> "" Then
                                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol3)).Length > 100 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCntRow + 1, String), CType(2, String), "hundred (100)", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCntRow + 1, String), CType(enumCOAValidation.MaxNoFigures, String), "hundred (100)", "", "")
                                         pf_ImportCFExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -557,7 +557,7 @@ Public Class clsAutomationCFTranDesc
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCntRow).Item(strDSCol3)).Length > 0 Then
                                     sCellStartChar = .Rows(iCntRow).Item(strDSCol3).ToString.Substring(0, 1)
                                     If sCellStartChar = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCntRow + 1, String), CType(4, String), "Description", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCntRow + 1, String), CType(enumCOAValidation.DectectSpacePrefix, String), "Description", "", "")
                                         pf_ImportCFExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -565,7 +565,7 @@ Public Class clsAutomationCFTranDesc
                                     ' last character, for example 4 for "Sales".
                                     sCellEndChar = .Rows(iCntRow).Item(strDSCol3).ToString.Substring(.Rows(iCntRow).Item(strDSCol3).ToString.Length - 1, 1)
                                     If sCellEndChar = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCntRow + 1, String), CType(26, String), "Description", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCntRow + 1, String), CType(enumCOAValidation.DectectSpacePostfix, String), "Description", "", "")
                                         ' Unlike the other errors, this one leaves blnValidate
                                         ' set, so the category checks below still run for the row.
                                         pf_ImportCFExcelValidation = False
@@ -623,7 +623,7 @@ Public Class clsAutomationCFTranDesc
 
                 ' Main Category Code
                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol4)).Length = 0 Then
-                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CType(iRowIndex + 1, String), CType(0, String), _
+                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CType(iRowIndex + 1, String), CType(enumCOAValidation.IsMissing, String), _
                                                                  "Cash flow main category code", "", "")
                     pf_ImportCFExcelValidationMainCatSubCat = False
                 End If
@@ -631,7 +631,7 @@ Public Class clsAutomationCFTranDesc
                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol4)).Length > 0 Then
                         sCellStartChar = .Rows(iRowIndex).Item(strDSCol4).ToString.Substring(0, 1)
                         If sCellStartChar = " " Then
-                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CType(iRowIndex + 1, String), CType(4, String), _
+                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CType(iRowIndex + 1, String), CType(enumCOAValidation.DectectSpacePrefix, String), _
                                                                         "Cash flow main category code", "", "")
                             pf_ImportCFExcelValidationMainCatSubCat = False
                         End If
@@ -640,7 +640,7 @@ Public Class clsAutomationCFTranDesc
 
                 ' Main Category Desc
                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol5)).Length = 0 Then
-                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CType(iRowIndex + 1, String), CType(0, String), _
+                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CType(iRowIndex + 1, String), CType(enumCOAValidation.IsMissing, String), _
                                                                  "Cash flow main category description", "", "")
                     pf_ImportCFExcelValidationMainCatSubCat = False
                 End If
@@ -648,7 +648,7 @@ Public Class clsAutomationCFTranDesc
                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol5)).Length > 0 Then
                         sCellStartChar = .Rows(iRowIndex).Item(strDSCol5).ToString.Substring(0, 1)
                         If sCellStartChar = " " Then
-                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CType(iRowIndex + 1, String), CType(4, String), _
+                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CType(iRowIndex + 1, String), CType(enumCOAValidation.DectectSpacePrefix, String), _
                                                                         "Cash flow main category description", "", "")
                             pf_ImportCFExcelValidationMainCatSubCat = False
                         End If
@@ -657,20 +657,20 @@ Public Class clsAutomationCFTranDesc
 
                 ' Sub Category 
                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol6)).Length = 0 Then
-                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", CType(iRowIndex + 1, String), CType(0, String), _
+                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", CType(iRowIndex + 1, String), CType(enumCOAValidation.IsMissing, String), _
                                                                  "Cash flow sub category code", "", "")
                     pf_ImportCFExcelValidationMainCatSubCat = False
                 End If
                 If Not FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol6)) = "" Then
                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol6)).Length > 10 Then
-                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", CType(iRowIndex + 1, String), CType(2, String), _
+                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", CType(iRowIndex + 1, String), CType(enumCOAValidation.MaxNoFigures, String), _
                                                                      "ten (10)", "", "")
                         pf_ImportCFExcelValidationMainCatSubCat = False
                     End If
                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol6)).Length > 0 Then
                         sCellStartChar = .Rows(iRowIndex).Item(strDSCol6).ToString.Substring(0, 1)
                         If sCellStartChar = " " Then
-                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", CType(iRowIndex + 1, String), CType(4, String), _
+                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", CType(iRowIndex + 1, String), CType(enumCOAValidation.DectectSpacePrefix, String), _
                                                                          "Cash flow main category code", "", "")
                             pf_ImportCFExcelValidationMainCatSubCat = False
                         Else
@@ -688,20 +688,20 @@ Public Class clsAutomationCFTranDesc
 
                 ' Sub Category Desc
                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol7)).Length = 0 Then
-                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CType(iRowIndex + 1, String), CType(0, String), _
+                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CType(iRowIndex + 1, String), CType(enumCOAValidation.IsMissing, String), _
                                                                  "Cash flow sub category description", "", "")
                     pf_ImportCFExcelValidationMainCatSubCat = False
                 End If
                 If Not FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol7)) = "" Then
                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol7)).Length > 100 Then
-                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CType(iRowIndex + 1, String), CType(2, String), _
+                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CType(iRowIndex + 1, String), CType(enumCOAValidation.MaxNoFigures, String), _
                                                                      "hundred (100)", "", "")
                         pf_ImportCFExcelValidationMainCatSubCat = False
                     End If
                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iRowIndex).Item(strDSCol7)).Length > 0 Then
                         sCellStartChar = .Rows(iRowIndex).Item(strDSCol7).ToString.Substring(0, 1)
                         If sCellStartChar = " " Then
-                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CType(iRowIndex + 1, String), CType(4, String), _
+                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CType(iRowIndex + 1, String), CType(enumCOAValidation.DectectSpacePrefix, String), _
                                                                          "Cash flow sub category description", "", "")
                             pf_ImportCFExcelValidationMainCatSubCat = False
                         End If
@@ -709,7 +709,7 @@ Public Class clsAutomationCFTranDesc
                         sCellEndChar = .Rows(iRowIndex).Item(strDSCol7).ToString.Substring( _
                             .Rows(iRowIndex).Item(strDSCol7).ToString.Length - 1, 1)
                         If sCellEndChar = " " Then
-                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CType(iRowIndex + 1, String), CType(26, String), _
+                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CType(iRowIndex + 1, String), CType(enumCOAValidation.DectectSpacePostfix, String), _
                                                                          "Cash flow sub category description", "", "")
                             pf_ImportCFExcelValidationMainCatSubCat = False
                         End If
@@ -767,7 +767,7 @@ Public Class clsAutomationCFTranDesc
                                 ' sFinCFTranHead.
                                 If gf_ValidatedCF(CType(Trim(.Rows(iCnt).Item(strDSCol1)), String), "", 1, sFinCFTranHead, "") = False Then
 
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CType(iCnt + 1, String), CType(12, String), _
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CType(iCnt + 1, String), CType(enumCOAValidation.RECORDNOTEXISTS_BUTSAMEDESC, String), _
                                                                                          "header", "", "")
                                     gf_ValidatedImportCFExcel = False
                                     blnValidate = False
@@ -783,7 +783,7 @@ Public Class clsAutomationCFTranDesc
                                     If sFinCFTranDesc = "" Then
                                         ' not exist in the system
                                         If gf_ValidatedCFDuplicate(CType(Trim(.Rows(iCnt).Item(strDSCol2)), String), CType(Trim(.Rows(iCnt).Item(strDSCol3)), String), "") Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCnt + 1, String), CType(7, String), _
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCnt + 1, String), CType(enumCOAValidation.UPDATEPROCESS, String), _
                                                                                                   "cash flow transaction description", "", "")
                                             gf_ValidatedImportCFExcel = False
                                             blnValidate = False
@@ -794,7 +794,7 @@ Public Class clsAutomationCFTranDesc
                                     If sFinCFTranDesc = "" Then
                                         ' not exist in the system
                                         If gf_ValidatedCFTransDescDuplicate(CType(Trim(.Rows(iCnt).Item(strDSCol2)), String), CType(Trim(.Rows(iCnt).Item(strDSCol3)), String), "") Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCnt + 1, String), CType(13, String), _
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCnt + 1, String), CType(enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, String), _
                                                                                            "cash flow transaction", "", "")
                                             gf_ValidatedImportCFExcel = False
                                             blnValidate = False
@@ -816,7 +816,7 @@ Public Class clsAutomationCFTranDesc
                                             sCfTranDesc = sCfTranDesc.Replace("'", "''")
                                             dr = dtblCFTranDesc.Select("TransactionHeaderCode = '" & sCfTran & "' AND Description <> '" & sCfTranDesc & "'")
                                             If dr.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCnt + 1, String), CType(11, String), _
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CType(iCnt + 1, String), CType(enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, String), _
                                                                                                "cash flow transaction description", strAddCFDescName, "")
                                                 gf_ValidatedImportCFExcel = False
                                                 blnValidate = False
@@ -837,7 +837,7 @@ Public Class clsAutomationCFTranDesc
                                                                                        sCfTranDescUpdate & "'")
 
                                             If drCFTranHead.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCnt + 1, String), CType(14, String), _
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CType(iCnt + 1, String), CType(enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, String), _
                                                                                                 "cash flow transaction", strAddCFDescName, "")
                                                 gf_ValidatedImportCFExcel = False
                                                 blnValidate = False
@@ -909,7 +909,7 @@ Public Class clsAutomationCFTranDesc
                                             drIntercoCF = dtblCFTranDesc.Select("TransactionHeaderCode = '" & sCfTran & "' AND Description = '" & sCfTranDesc & "'" _
                                                                                  & " AND IntercoCFSetting <> '" & sIntercoCFSetting & "'")
                                             If drIntercoCF.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", CType(iCnt + 1, String), CType(20, String), _
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", CType(iCnt + 1, String), CType(enumCOAValidation.TRANSACTION_DESC_DISTINCT, String), _
                                                                                                "", strAddCFDescName, "")
                                                 gf_ValidatedImportCFExcel = False
                                                 blnValidate = False
@@ -986,12 +986,12 @@ Public Class clsAutomationCFTranDesc
 
             If Not gf_ValidatedCFMainCatCode(CType(Trim(dt.Rows(iRowIndex).Item(strDSCol4)), String), CType(Trim(dt.Rows(iRowIndex).Item(strDSCol5)), String), _
                                              sFinMainCategoryCode, "") Then
-                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CType(iRowIndex + 1, String), CType(12, String), "cash flow main category", "", "")
+                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CType(iRowIndex + 1, String), CType(enumCOAValidation.RECORDNOTEXISTS_BUTSAMEDESC, String), "cash flow main category", "", "")
                 gf_ValidatedImportCFExcelMainCatSubCat = False
             End If
             If Not (sFinMainCategoryCode = "") Then
                 If Not gf_ValidatedCFMainCat2345(CType(Trim(dt.Rows(iRowIndex).Item(strDSCol4)), String), CType(Trim(dt.Rows(iRowIndex).Item(strDSCol5)), String), "") Then
-                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CType(iRowIndex + 1, String), CType(29, String), "", "", "")
+                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CType(iRowIndex + 1, String), CType(enumCOAValidation.CFMainCFCodeOnly2345, String), "", "", "")
                     gf_ValidatedImportCFExcelMainCatSubCat = False
                 End If
             End If
@@ -1036,7 +1036,7 @@ Public Class clsAutomationCFTranDesc
                     If pclsAutomationCOA.gf_ValidatedCFSubCatDuplicated(sSubCode, sSubDesc, "") Then
                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, _
                                                                          strColumnSubCatIndex, CType(iRow + 1, String), _
-                                                                         CType(7, String), "cash flow sub category", _
+                                                                         CType(enumCOAValidation.UPDATEPROCESS, String), "cash flow sub category", _
                                                                          sOrWorksheetName, "")
                         gf_ValidateSubCategory = False
                         blnValidate = False
@@ -1049,7 +1049,7 @@ Public Class clsAutomationCFTranDesc
                     If pclsAutomationCOA.gf_ValidatedCFSubCatDescDuplicated(sSubCode, sSubDesc, "") Then
                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, _
                                                                          strColumnSubCatIndex, CType(iRow + 1, String), _
-                                                                         CType(13, String), "cash flow sub category", _
+                                                                         CType(enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, String), "cash flow sub category", _
                                                                          sOrWorksheetName, "")
                         gf_ValidateSubCategory = False
                         blnValidate = False
@@ -1068,7 +1068,7 @@ Public Class clsAutomationCFTranDesc
                         If drNewSubCategory.Length > 0 Then
                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, _
                                                                         strColumnSubCatIndex, CType(iRow + 1, String), _
-                                                                        CType(11, String), "cash flow sub category", _
+                                                                        CType(enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, String), "cash flow sub category", _
                                                                         sOrWorksheetName, "")
                             gf_ValidateSubCategory = False
                             blnValidate = False
@@ -1089,7 +1089,7 @@ Public Class clsAutomationCFTranDesc
                         If drSubCategory.Length > 0 Then
                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, _
                                                                                  strColumnSubCatIndex, CType(iRow + 1, String), _
-                                                                                 CType(14, String), "cash flow sub category", _
+                                                                                 CType(enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, String), "cash flow sub category", _
                                                                                  sOrWorksheetName, "")
                             gf_ValidateSubCategory = False
                             blnValidate = False
@@ -1104,7 +1104,7 @@ Public Class clsAutomationCFTranDesc
                                                       sMainDesc, sFinSubCategoryCode, "") = False Then
                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, _
                                                                          strColumnSubCatIndex, CType(iRow + 1, String), _
-                                                                         CType(10, String), "cash flow sub category", _
+                                                                         CType(enumCOAValidation.CFCATEGORYSUBCODEMISMATCH, String), "cash flow sub category", _
                                                                          sOrWorksheetName, "")
                         gf_ValidateSubCategory = False
                         blnValidate = False

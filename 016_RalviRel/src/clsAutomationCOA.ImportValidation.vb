@@ -65,7 +65,7 @@ Partial Public Class clsAutomationCOA
                                             ' The letter is the worksheet column the error is
                                             ' reported against. vRowPos + 1 makes the row position
                                             ' one-based.
-                                            .ps_ImportCOAExcelValidation(tblErrorLog, "B", vRowPos + 1, 12, "level 1", sOrWorksheetName, "")
+                                            .ps_ImportCOAExcelValidation(tblErrorLog, "B", vRowPos + 1, enumCOAValidation.RECORDNOTEXISTS_BUTSAMEDESC, "level 1", sOrWorksheetName, "")
                                         End With
                                         gf_ValidatedImportCOAExcel = False
                                         vValidatedFlag = False
@@ -84,7 +84,7 @@ Partial Public Class clsAutomationCOA
                                             ' only when level 2 accounts are not being imported.
                                             ' The checkbox text is passed into the message.
                                             If chkL2Code.Checked = False Then
-                                                Me.ps_ImportCOAExcelValidation(tblErrorLog, "D", vRowPos + 1, 6, "level 2", sOrWorksheetName, chkL2Code.Text)
+                                                Me.ps_ImportCOAExcelValidation(tblErrorLog, "D", vRowPos + 1, enumCOAValidation.INSERTPROCESS, "level 2", sOrWorksheetName, chkL2Code.Text)
                                                 gf_ValidatedImportCOAExcel = False
                                                 vValidatedFlag = False
                                             End If
@@ -99,7 +99,7 @@ Partial Public Class clsAutomationCOA
                                     ' existing level 2 code is accepted as a parent.
                                     If chkL2Code.Checked = True And chkL3Code.Checked = False And chkL4Code.Checked = False Then
                                         If sCOALevelThree <> "" Then
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "D", vRowPos + 1, 8, "Level 2 account", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "D", vRowPos + 1, enumCOAValidation.INSERTPROCESSFAIL, "Level 2 account", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -113,7 +113,7 @@ Partial Public Class clsAutomationCOA
                                         ' A True result is the failure here (error 7), the reverse
                                         ' of gf_ValidatedCOALevel, where False is the failure.
                                         If .gf_ValidatedCOALevelDuplicate(Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)), Trim(lDatatable.Rows(vRowPos)(strDSCol4)), 2, "") Then
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "D", vRowPos + 1, 7, "level 2", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "D", vRowPos + 1, enumCOAValidation.UPDATEPROCESS, "level 2", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -124,7 +124,7 @@ Partial Public Class clsAutomationCOA
                                     With Me
                                         ' True is again the failure (error 13).
                                         If .gf_ValidatedCOALevelDescDuplicate(Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)), Trim(lDatatable.Rows(vRowPos)(strDSCol4)), 2, "") Then
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "D", vRowPos + 1, 13, "level 2", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "D", vRowPos + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "level 2", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -145,7 +145,7 @@ Partial Public Class clsAutomationCOA
                                         strDescription = strDescription.Replace("'", "''")
                                         Dim drAry() As DataRow = dtblLevelTwo.Select("COA_LevelTwo_Code = '" & Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)) & "' AND Description <> '" & strDescription & "'")
                                         If drAry.Length > 0 Then ''error existing ; 
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "C", vRowPos + 1, 11, "level 2", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "C", vRowPos + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "level 2", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -158,7 +158,7 @@ Partial Public Class clsAutomationCOA
                                         strDescription = strDescription.Replace("'", "''")
                                         Dim drAry() As DataRow = dtblLevelTwo.Select("COA_LevelTwo_Code <> '" & Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)) & "' AND Description = '" & strDescription & "'")
                                         If drAry.Length > 0 Then ''error existing ; 
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "D", vRowPos + 1, 14, "level 2", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "D", vRowPos + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "level 2", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -173,7 +173,7 @@ Partial Public Class clsAutomationCOA
                                         ' accounts are not being imported.
                                         If .gf_ValidatedCOALevel(Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)) & Trim(lDatatable.Rows(vRowPos)(strDSCol5)), Trim(lDatatable.Rows(vRowPos)(strDSCol6)), 3, sCOALevelFour, "") = False Then
                                             If chkL3Code.Checked = False Then
-                                                Me.ps_ImportCOAExcelValidation(tblErrorLog, "F", vRowPos + 1, 6, "level 3", sOrWorksheetName, chkL3Code.Text)
+                                                Me.ps_ImportCOAExcelValidation(tblErrorLog, "F", vRowPos + 1, enumCOAValidation.INSERTPROCESS, "level 3", sOrWorksheetName, chkL3Code.Text)
                                                 gf_ValidatedImportCOAExcel = False
                                                 vValidatedFlag = False
                                             End If
@@ -187,7 +187,7 @@ Partial Public Class clsAutomationCOA
                                     If chkL3Code.Checked = True And chkL4Code.Checked = False Then
 
                                         If sCOALevelFour <> "" Then
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "F", vRowPos + 1, 8, "Level 3 account", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "F", vRowPos + 1, enumCOAValidation.INSERTPROCESSFAIL, "Level 3 account", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -196,7 +196,7 @@ Partial Public Class clsAutomationCOA
                                 If vValidatedFlag Then
                                     With Me
                                         If .gf_ValidatedCOALevelDuplicate(Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)) & Trim(lDatatable.Rows(vRowPos)(strDSCol5)), Trim(lDatatable.Rows(vRowPos)(strDSCol6)), 3, "") Then
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "F", vRowPos + 1, 7, "level 3", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "F", vRowPos + 1, enumCOAValidation.UPDATEPROCESS, "level 3", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -206,7 +206,7 @@ Partial Public Class clsAutomationCOA
                                 If vValidatedFlag Then
                                     With Me
                                         If .gf_ValidatedCOALevelDescDuplicate(Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)) & Trim(lDatatable.Rows(vRowPos)(strDSCol5)), Trim(lDatatable.Rows(vRowPos)(strDSCol6)), 3, "") Then
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "F", vRowPos + 1, 13, "level 3", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "F", vRowPos + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "level 3", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -221,7 +221,7 @@ Partial Public Class clsAutomationCOA
                                         strDescription = strDescription.Replace("'", "''")
                                         Dim drAry() As DataRow = dtblLevelThree.Select("COA_LevelThree_Code = '" & Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)) & Trim(lDatatable.Rows(vRowPos)(strDSCol5)) & "' AND Description <> '" & strDescription & "'")
                                         If drAry.Length > 0 Then ''error existing ; 
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "E", vRowPos + 1, 11, "level 3", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "E", vRowPos + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "level 3", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -234,7 +234,7 @@ Partial Public Class clsAutomationCOA
                                         strDescription = strDescription.Replace("'", "''")
                                         Dim drAry() As DataRow = dtblLevelThree.Select("COA_LevelThree_Code <> '" & Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)) & Trim(lDatatable.Rows(vRowPos)(strDSCol5)) & "' AND Description = '" & strDescription & "'")
                                         If drAry.Length > 0 Then ''error existing ; 
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "F", vRowPos + 1, 14, "level 3", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "F", vRowPos + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "level 3", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -255,13 +255,13 @@ Partial Public Class clsAutomationCOA
                                         ' under Entry 3 below.
                                         If .gf_ValidatedCOALevel(Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)) & Trim(lDatatable.Rows(vRowPos)(strDSCol5)) & Trim(lDatatable.Rows(vRowPos)(strDSCol7)), Trim(lDatatable.Rows(vRowPos)(strDSCol8)), 4, sCOALevelOne, "") = False Then
                                             If chkL4Code.Checked = False Then
-                                                Me.ps_ImportCOAExcelValidation(tblErrorLog, "H", vRowPos + 1, 6, "level 4", sOrWorksheetName, chkL4Code.Text)
+                                                Me.ps_ImportCOAExcelValidation(tblErrorLog, "H", vRowPos + 1, enumCOAValidation.INSERTPROCESS, "level 4", sOrWorksheetName, chkL4Code.Text)
                                                 gf_ValidatedImportCOAExcel = False
                                                 vValidatedFlag = False
                                             End If
                                         Else
                                             ' 2013, jan ==start
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "H", vRowPos + 1, 8, "Level 4 account", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "H", vRowPos + 1, enumCOAValidation.INSERTPROCESSFAIL, "Level 4 account", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                             ' 2013, jan ==End
@@ -272,7 +272,7 @@ Partial Public Class clsAutomationCOA
                                 If vValidatedFlag Then
                                     With Me
                                         If .gf_ValidatedCOALevelDuplicate(Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)) & Trim(lDatatable.Rows(vRowPos)(strDSCol5)) & Trim(lDatatable.Rows(vRowPos)(strDSCol7)), Trim(lDatatable.Rows(vRowPos)(strDSCol8)), 4, "") Then
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "H", vRowPos + 1, 7, "level 4", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "H", vRowPos + 1, enumCOAValidation.UPDATEPROCESS, "level 4", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -281,7 +281,7 @@ Partial Public Class clsAutomationCOA
                                 If vValidatedFlag Then
                                     With Me
                                         If .gf_ValidatedCOALevelDescDuplicate(Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)) & Trim(lDatatable.Rows(vRowPos)(strDSCol5)) & Trim(lDatatable.Rows(vRowPos)(strDSCol7)), Trim(lDatatable.Rows(vRowPos)(strDSCol8)), 4, "") Then
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "H", vRowPos + 1, 13, "level 4", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "H", vRowPos + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "level 4", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -296,7 +296,7 @@ Partial Public Class clsAutomationCOA
                                         strDescription = strDescription.Replace("'", "''")
                                         Dim drAry() As DataRow = dtblLevelFour.Select("COA_Code = '" & Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)) & Trim(lDatatable.Rows(vRowPos)(strDSCol5)) & Trim(lDatatable.Rows(vRowPos)(strDSCol7)) & "' AND Description <> '" & strDescription & "'")
                                         If drAry.Length > 0 Then ''error existing ; 
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "G", vRowPos + 1, 11, "level 4", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "G", vRowPos + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "level 4", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -310,7 +310,7 @@ Partial Public Class clsAutomationCOA
                                         strDescription = strDescription.Replace("'", "''")
                                         Dim drAry() As DataRow = dtblLevelFour.Select("COA_Code <> '" & Trim(lDatatable.Rows(vRowPos)(strDSCol1)) & Trim(lDatatable.Rows(vRowPos)(strDSCol3)) & Trim(lDatatable.Rows(vRowPos)(strDSCol5)) & Trim(lDatatable.Rows(vRowPos)(strDSCol7)) & "' AND Description = '" & strDescription & "'")
                                         If drAry.Length > 0 Then ''error existing ; 
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "H", vRowPos + 1, 14, "level 4", sOrWorksheetName, "")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "H", vRowPos + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "level 4", sOrWorksheetName, "")
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False
                                         End If
@@ -397,7 +397,7 @@ Partial Public Class clsAutomationCOA
                                         ' account. sCOAMainCate from this call becomes
                                         ' Fin_MainCategoryCode on the new sub-category row.
                                         If .gf_ValidatedCFMainCat("0", 0, Trim(lDatatable.Rows(vRowPos)(strDSCol10)), Trim(lDatatable.Rows(vRowPos)(strDSCol11)), sCOAMainCate, "") = False Then
-                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "J", vRowPos + 1, 12, "", sOrWorksheetName, "cash flow main category")
+                                            Me.ps_ImportCOAExcelValidation(tblErrorLog, "J", vRowPos + 1, enumCOAValidation.RECORDNOTEXISTS_BUTSAMEDESC, "", sOrWorksheetName, "cash flow main category")
 
                                             gf_ValidatedImportCOAExcel = False
                                             vValidatedFlag = False

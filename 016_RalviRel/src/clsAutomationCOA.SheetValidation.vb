@@ -62,7 +62,7 @@ Partial Public Class clsAutomationCOA
                                     ' length, space and numeric checks below sit behind the
                                     ' non-empty test, so an empty cell does not also fail those.
                                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol1)).Length = 0 Then
-                                        ps_ImportCOAExcelValidation(tblErrorLog, "A", lCtr + 1, 0, "Level 1 code", sOrWorksheetName, "")
+                                        ps_ImportCOAExcelValidation(tblErrorLog, "A", lCtr + 1, enumCOAValidation.IsMissing, "Level 1 code", sOrWorksheetName, "")
                                         pf_ImportCOAExcelValidation = False
                                         llngError = False
                                     End If
@@ -72,7 +72,7 @@ Partial Public Class clsAutomationCOA
                                         ' and Level 3 and Level 4 codes exactly 3. Kind 1 carries
                                         ' the expected length as its text.
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol1)).Length <> 2 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "A", lCtr + 1, 1, "2", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "A", lCtr + 1, enumCOAValidation.LenNotMatch, "2", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                             llngError = False
                                         End If
@@ -84,7 +84,7 @@ Partial Public Class clsAutomationCOA
                                             lstrChkL1Code = .Rows(lCtr).Item(strDSCol1).ToString.Substring(0, 1)
 
                                             If lstrChkL1Code = " " Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "A", lCtr + 1, 4, "Level 1 code", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "A", lCtr + 1, enumCOAValidation.DectectSpacePrefix, "Level 1 code", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                                 llngError = False
                                             End If
@@ -95,7 +95,7 @@ Partial Public Class clsAutomationCOA
                                         ' A value like "A1" passes the length check but still
                                         ' fails here with kind 3.
                                         If Not IsNumeric(.Rows(lCtr).Item(strDSCol1)) Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "A", lCtr + 1, 3, "", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "A", lCtr + 1, enumCOAValidation.NotNumeric, "", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                             llngError = False
                                         End If
@@ -105,14 +105,14 @@ Partial Public Class clsAutomationCOA
                                     ' most 100 characters, and they are checked for both a leading
                                     ' and a trailing space.
                                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol2)).Length = 0 Then
-                                        ps_ImportCOAExcelValidation(tblErrorLog, "B", lCtr + 1, 0, "Level 1 description", sOrWorksheetName, "")
+                                        ps_ImportCOAExcelValidation(tblErrorLog, "B", lCtr + 1, enumCOAValidation.IsMissing, "Level 1 description", sOrWorksheetName, "")
                                         pf_ImportCOAExcelValidation = False
                                         llngError = False
                                     End If
 
                                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol2)) <> "" Then
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol2)).Length > 100 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "B", lCtr + 1, 2, "hundred (100)", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "B", lCtr + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                             llngError = False
                                         End If
@@ -121,7 +121,7 @@ Partial Public Class clsAutomationCOA
                                             lstrChkL2Code = .Rows(lCtr).Item(strDSCol2).ToString.Substring(0, 1)
 
                                             If lstrChkL2Code = " " Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "B", lCtr + 1, 4, "Level 1 description", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "B", lCtr + 1, enumCOAValidation.DectectSpacePrefix, "Level 1 description", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                                 llngError = False
                                             End If
@@ -132,7 +132,7 @@ Partial Public Class clsAutomationCOA
                                             lstrChkL2Code = .Rows(lCtr).Item(strDSCol2).ToString.Substring(.Rows(lCtr).Item(strDSCol2).ToString.Length - 1, 1)
 
                                             If lstrChkL2Code = " " Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "B", lCtr + 1, 26, "Level 1 description", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "B", lCtr + 1, enumCOAValidation.DectectSpacePostfix, "Level 1 description", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                                 llngError = False
                                             End If
@@ -148,13 +148,13 @@ Partial Public Class clsAutomationCOA
                                     ' Ticking Level 4 alone therefore checks every level below it.
                                     If chkL2Code.Checked Or chkL3Code.Checked Or chkL4Code.Checked Then
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol3)).Length = 0 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "C", lCtr + 1, 0, "Level 2 code", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "C", lCtr + 1, enumCOAValidation.IsMissing, "Level 2 code", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol3)) <> "" Then
                                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol3)).Length <> 2 Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "C", lCtr + 1, 1, "2", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "C", lCtr + 1, enumCOAValidation.LenNotMatch, "2", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
 
@@ -162,25 +162,25 @@ Partial Public Class clsAutomationCOA
                                                 lstrChkL2Code = .Rows(lCtr).Item(strDSCol3).ToString.Substring(0, 1)
 
                                                 If lstrChkL2Code = " " Then
-                                                    ps_ImportCOAExcelValidation(tblErrorLog, "C", lCtr + 1, 4, "Level 2 code", sOrWorksheetName, "")
+                                                    ps_ImportCOAExcelValidation(tblErrorLog, "C", lCtr + 1, enumCOAValidation.DectectSpacePrefix, "Level 2 code", sOrWorksheetName, "")
                                                     pf_ImportCOAExcelValidation = False
                                                 End If
                                             End If
 
                                             If Not IsNumeric(.Rows(lCtr).Item(strDSCol3)) Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "C", lCtr + 1, 3, "", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "C", lCtr + 1, enumCOAValidation.NotNumeric, "", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol4)).Length = 0 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "D", lCtr + 1, 0, "Level 2 description", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "D", lCtr + 1, enumCOAValidation.IsMissing, "Level 2 description", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol4)) <> "" Then
                                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol4)).Length > 100 Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "D", lCtr + 1, 2, "hundred (100)", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "D", lCtr + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
 
@@ -191,14 +191,14 @@ Partial Public Class clsAutomationCOA
                                                 lstrChkL4Code = .Rows(lCtr).Item(strDSCol4).ToString.Substring(0, 1)
 
                                                 If lstrChkL4Code = " " Then
-                                                    ps_ImportCOAExcelValidation(tblErrorLog, "D", lCtr + 1, 4, "Level 2 description", sOrWorksheetName, "")
+                                                    ps_ImportCOAExcelValidation(tblErrorLog, "D", lCtr + 1, enumCOAValidation.DectectSpacePrefix, "Level 2 description", sOrWorksheetName, "")
                                                     pf_ImportCOAExcelValidation = False
                                                 End If
 
                                                 lstrChkL4Code = .Rows(lCtr).Item(strDSCol4).ToString.Substring(.Rows(lCtr).Item(strDSCol4).ToString.Length - 1, 1)
 
                                                 If lstrChkL4Code = " " Then
-                                                    ps_ImportCOAExcelValidation(tblErrorLog, "D", lCtr + 1, 26, "Level 2 description", sOrWorksheetName, "")
+                                                    ps_ImportCOAExcelValidation(tblErrorLog, "D", lCtr + 1, enumCOAValidation.DectectSpacePostfix, "Level 2 description", sOrWorksheetName, "")
                                                     pf_ImportCOAExcelValidation = False
                                                 End If
                                             End If
@@ -209,13 +209,13 @@ Partial Public Class clsAutomationCOA
                                     ' once Level 3 or Level 4 is imported.
                                     If chkL3Code.Checked Or chkL4Code.Checked Then
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol5)).Length = 0 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "E", lCtr + 1, 0, "Level 3 code", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "E", lCtr + 1, enumCOAValidation.IsMissing, "Level 3 code", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol5)) <> "" Then
                                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol5)).Length <> 3 Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "E", lCtr + 1, 1, "3", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "E", lCtr + 1, enumCOAValidation.LenNotMatch, "3", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
 
@@ -223,25 +223,25 @@ Partial Public Class clsAutomationCOA
                                                 lstrChkL3Code = .Rows(lCtr).Item(strDSCol5).ToString.Substring(0, 1)
 
                                                 If lstrChkL3Code = " " Then
-                                                    ps_ImportCOAExcelValidation(tblErrorLog, "E", lCtr + 1, 4, "Level 3 code", sOrWorksheetName, "")
+                                                    ps_ImportCOAExcelValidation(tblErrorLog, "E", lCtr + 1, enumCOAValidation.DectectSpacePrefix, "Level 3 code", sOrWorksheetName, "")
                                                     pf_ImportCOAExcelValidation = False
                                                 End If
                                             End If
 
                                             If Not IsNumeric(.Rows(lCtr).Item(strDSCol5)) Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "E", lCtr + 1, 3, "", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "E", lCtr + 1, enumCOAValidation.NotNumeric, "", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol6)).Length = 0 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "F", lCtr + 1, 0, "Level 3 description", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "F", lCtr + 1, enumCOAValidation.IsMissing, "Level 3 description", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol6)) <> "" Then
                                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol6)).Length > 100 Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "F", lCtr + 1, 2, "hundred (100)", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "F", lCtr + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
 
@@ -249,14 +249,14 @@ Partial Public Class clsAutomationCOA
                                                 lstrChkL4Code = .Rows(lCtr).Item(strDSCol6).ToString.Substring(0, 1)
 
                                                 If lstrChkL4Code = " " Then
-                                                    ps_ImportCOAExcelValidation(tblErrorLog, "F", lCtr + 1, 4, "Level 3 description", sOrWorksheetName, "")
+                                                    ps_ImportCOAExcelValidation(tblErrorLog, "F", lCtr + 1, enumCOAValidation.DectectSpacePrefix, "Level 3 description", sOrWorksheetName, "")
                                                     pf_ImportCOAExcelValidation = False
                                                 End If
 
                                                 lstrChkL4Code = .Rows(lCtr).Item(strDSCol6).ToString.Substring(.Rows(lCtr).Item(strDSCol6).ToString.Length - 1, 1)
 
                                                 If lstrChkL4Code = " " Then
-                                                    ps_ImportCOAExcelValidation(tblErrorLog, "F", lCtr + 1, 26, "Level 3 description", sOrWorksheetName, "")
+                                                    ps_ImportCOAExcelValidation(tblErrorLog, "F", lCtr + 1, enumCOAValidation.DectectSpacePostfix, "Level 3 description", sOrWorksheetName, "")
                                                     pf_ImportCOAExcelValidation = False
                                                 End If
                                             End If
@@ -267,14 +267,14 @@ Partial Public Class clsAutomationCOA
                                     ' flag in column N below.
                                     If chkL4Code.Checked Then
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol7)).Length = 0 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "G", lCtr + 1, 0, "Level 4 code", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "G", lCtr + 1, enumCOAValidation.IsMissing, "Level 4 code", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol7)) <> "" Then
 
                                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol7)).Length <> 3 Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "G", lCtr + 1, 1, "3", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "G", lCtr + 1, enumCOAValidation.LenNotMatch, "3", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
 
@@ -282,25 +282,25 @@ Partial Public Class clsAutomationCOA
                                                 lstrChkL4Code = .Rows(lCtr).Item(strDSCol7).ToString.Substring(0, 1)
 
                                                 If lstrChkL4Code = " " Then
-                                                    ps_ImportCOAExcelValidation(tblErrorLog, "G", lCtr + 1, 4, "Level 4 code", sOrWorksheetName, "")
+                                                    ps_ImportCOAExcelValidation(tblErrorLog, "G", lCtr + 1, enumCOAValidation.DectectSpacePrefix, "Level 4 code", sOrWorksheetName, "")
                                                     pf_ImportCOAExcelValidation = False
                                                 End If
                                             End If
 
                                             If Not IsNumeric(.Rows(lCtr).Item(strDSCol7)) Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "G", lCtr + 1, 3, "", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "G", lCtr + 1, enumCOAValidation.NotNumeric, "", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol8)).Length = 0 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "H", lCtr + 1, 0, "Level 4 description", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "H", lCtr + 1, enumCOAValidation.IsMissing, "Level 4 description", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol8)) <> "" Then
                                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol8)).Length > 100 Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "H", lCtr + 1, 2, "hundred (100)", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "H", lCtr + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
 
@@ -308,27 +308,27 @@ Partial Public Class clsAutomationCOA
                                                 lstrChkL4Code = .Rows(lCtr).Item(strDSCol8).ToString.Substring(0, 1)
 
                                                 If lstrChkL4Code = " " Then
-                                                    ps_ImportCOAExcelValidation(tblErrorLog, "H", lCtr + 1, 4, "Level 4 description", sOrWorksheetName, "")
+                                                    ps_ImportCOAExcelValidation(tblErrorLog, "H", lCtr + 1, enumCOAValidation.DectectSpacePrefix, "Level 4 description", sOrWorksheetName, "")
                                                     pf_ImportCOAExcelValidation = False
                                                 End If
 
                                                 lstrChkL4Code = .Rows(lCtr).Item(strDSCol8).ToString.Substring(.Rows(lCtr).Item(strDSCol8).ToString.Length - 1, 1)
 
                                                 If lstrChkL4Code = " " Then
-                                                    ps_ImportCOAExcelValidation(tblErrorLog, "H", lCtr + 1, 26, "Level 4 description", sOrWorksheetName, "")
+                                                    ps_ImportCOAExcelValidation(tblErrorLog, "H", lCtr + 1, enumCOAValidation.DectectSpacePostfix, "Level 4 description", sOrWorksheetName, "")
                                                     pf_ImportCOAExcelValidation = False
                                                 End If
                                             End If
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol9)).Length = 0 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "I", lCtr + 1, 0, "Segment description", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "I", lCtr + 1, enumCOAValidation.IsMissing, "Segment description", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol9)) <> "" Then
                                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol9)).Length > 100 Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "I", lCtr + 1, 2, "hundred (100)", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "I", lCtr + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
                                         End If
@@ -340,7 +340,7 @@ Partial Public Class clsAutomationCOA
                                     ' characters, and the sub category code at most 10.
                                     If chkL4Code.Checked Or chkSubCat.Checked Then
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol10)).Length = 0 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "J", lCtr + 1, 0, "Cash flow main category code", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "J", lCtr + 1, enumCOAValidation.IsMissing, "Cash flow main category code", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                         End If
 
@@ -348,31 +348,31 @@ Partial Public Class clsAutomationCOA
                                         ' no numeric or space test, unlike the level codes.
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol10)) <> "" Then
                                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol10)).Length > 6 Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "J", lCtr + 1, 2, "six (6)", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "J", lCtr + 1, enumCOAValidation.MaxNoFigures, "six (6)", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol11)).Length = 0 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "K", lCtr + 1, 0, "Cash flow main category description", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "K", lCtr + 1, enumCOAValidation.IsMissing, "Cash flow main category description", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol11)) <> "" Then
                                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol11)).Length > 100 Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "K", lCtr + 1, 2, "hundred (100)", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "K", lCtr + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol12)).Length = 0 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "L", lCtr + 1, 0, "Cash flow sub category code", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "L", lCtr + 1, enumCOAValidation.IsMissing, "Cash flow sub category code", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol12)) <> "" Then
                                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol12)).Length > 10 Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "L", lCtr + 1, 2, "hundred (10)", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "L", lCtr + 1, enumCOAValidation.MaxNoFigures, "hundred (10)", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
 
@@ -385,7 +385,7 @@ Partial Public Class clsAutomationCOA
                                                 lstrChkSegCode = .Rows(lCtr).Item(strDSCol12).ToString.Substring(0, 1)
 
                                                 If lstrChkSegCode = " " Then
-                                                    ps_ImportCOAExcelValidation(tblErrorLog, "L", lCtr + 1, 4, "Cash flow sub category code", sOrWorksheetName, "")
+                                                    ps_ImportCOAExcelValidation(tblErrorLog, "L", lCtr + 1, enumCOAValidation.DectectSpacePrefix, "Cash flow sub category code", sOrWorksheetName, "")
                                                     pf_ImportCOAExcelValidation = False
                                                 Else
                                                     lstrTemp = .Rows(lCtr).Item(strDSCol12).ToString
@@ -404,13 +404,13 @@ Partial Public Class clsAutomationCOA
                                         ' same presence, 100 character and leading and trailing
                                         ' space checks as the level descriptions.
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol13)).Length = 0 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "M", lCtr + 1, 0, "Cash flow sub category description", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "M", lCtr + 1, enumCOAValidation.IsMissing, "Cash flow sub category description", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                         End If
 
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol13)) <> "" Then
                                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol13)).Length > 100 Then
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "M", lCtr + 1, 2, "hundred (100)", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "M", lCtr + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
 
@@ -418,14 +418,14 @@ Partial Public Class clsAutomationCOA
                                                 lstrChkSegCode = .Rows(lCtr).Item(strDSCol13).ToString.Substring(0, 1)
 
                                                 If lstrChkSegCode = " " Then
-                                                    ps_ImportCOAExcelValidation(tblErrorLog, "M", lCtr + 1, 4, "Cash flow sub category description", sOrWorksheetName, "")
+                                                    ps_ImportCOAExcelValidation(tblErrorLog, "M", lCtr + 1, enumCOAValidation.DectectSpacePrefix, "Cash flow sub category description", sOrWorksheetName, "")
                                                     pf_ImportCOAExcelValidation = False
                                                 End If
 
                                                 lstrChkSegCode = .Rows(lCtr).Item(strDSCol13).ToString.Substring(.Rows(lCtr).Item(strDSCol13).ToString.Length - 1, 1)
 
                                                 If lstrChkSegCode = " " Then
-                                                    ps_ImportCOAExcelValidation(tblErrorLog, "M", lCtr + 1, 26, "Cash flow sub category description", sOrWorksheetName, "")
+                                                    ps_ImportCOAExcelValidation(tblErrorLog, "M", lCtr + 1, enumCOAValidation.DectectSpacePostfix, "Cash flow sub category description", sOrWorksheetName, "")
                                                     pf_ImportCOAExcelValidation = False
                                                 End If
                                             End If
@@ -436,7 +436,7 @@ Partial Public Class clsAutomationCOA
                                     ' 4 import.
                                     If chkL4Code.Checked Then
                                         If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol14)).Length = 0 Then
-                                            ps_ImportCOAExcelValidation(tblErrorLog, "N", lCtr + 1, 0, "Disclosure item", sOrWorksheetName, "")
+                                            ps_ImportCOAExcelValidation(tblErrorLog, "N", lCtr + 1, enumCOAValidation.IsMissing, "Disclosure item", sOrWorksheetName, "")
                                             pf_ImportCOAExcelValidation = False
                                         End If
 
@@ -451,7 +451,7 @@ Partial Public Class clsAutomationCOA
                                                 Or FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol14)).ToLower = "true" _
                                                 Or FMergeBusiness.clsExtended.IsDBStrNull(.Rows(lCtr).Item(strDSCol14)).ToLower = "false" Then
                                             Else
-                                                ps_ImportCOAExcelValidation(tblErrorLog, "N", lCtr + 1, 5, "", sOrWorksheetName, "")
+                                                ps_ImportCOAExcelValidation(tblErrorLog, "N", lCtr + 1, enumCOAValidation.OnlyEntryYesORNo, "", sOrWorksheetName, "")
                                                 pf_ImportCOAExcelValidation = False
                                             End If
                                         End If

@@ -425,14 +425,14 @@ Public Class clsAutomationCurrencySchedule
                                 ' A blank code is logged against column A. A blank description is
                                 ' logged against column B in the same row.
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(LngIndex)("CurrencyCode")).Length() = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", LngIndex + 1, 0, "Currency Code", "", "") ' used to validate combined fields
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", LngIndex + 1, enumCOAValidation.IsMissing, "Currency Code", "", "") ' used to validate combined fields
                                     pf_ImportCurrencyExcelValidation = False
                                     blnRequireField = False
                                 End If
 
                                 ' Validate Currency Description is not null
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(LngIndex)("Description")).Length() = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", LngIndex + 1, 0, "Currency Description", "", "") ' used to validate combined fields
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", LngIndex + 1, enumCOAValidation.IsMissing, "Currency Description", "", "") ' used to validate combined fields
                                     pf_ImportCurrencyExcelValidation = False
                                     blnRequireField = False
                                 End If
@@ -446,20 +446,20 @@ Public Class clsAutomationCurrencySchedule
                                     If Not FMergeBusiness.clsExtended.IsDBStrNull(.Rows(LngIndex)("ClosingRate")) = "" Then
 
                                         If Not IsNumeric(.Rows(LngIndex)("ClosingRate")) Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", LngIndex + 1, 3, "", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", LngIndex + 1, enumCOAValidation.NotNumeric, "", "", "")
                                             pf_ImportCurrencyExcelValidation = False
                                             blnRequireField = False
                                         Else
                                             'Closing rate has negative number
                                             If FMergeBusiness.clsExtended.IsDBNumberNull(.Rows(LngIndex)("ClosingRate")) < 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", LngIndex + 1, 24, "", "", "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", LngIndex + 1, enumCOAValidation.OnlyPositiveAmount, "", "", "")
                                                 pf_ImportCurrencyExcelValidation = False
                                                 blnRequireField = False
                                             End If
 
                                             'Closing rate has zero
                                             If FMergeBusiness.clsExtended.IsDBNumberNull(.Rows(LngIndex)("ClosingRate")) = 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", LngIndex + 1, 28, "", "", "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", LngIndex + 1, enumCOAValidation.NOEXCHANGERATE0, "", "", "")
                                                 pf_ImportCurrencyExcelValidation = False
                                                 blnRequireField = False
                                             End If
@@ -468,7 +468,7 @@ Public Class clsAutomationCurrencySchedule
                                             Dim strTransactionAmount As String() = Trim(FMergeBusiness.clsExtended.IsDBStrNull(.Rows(LngIndex)("ClosingRate"))).Split(".")
                                             If strTransactionAmount.Length > 1 Then
                                                 If strTransactionAmount(1).Length() > 13 Then
-                                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", LngIndex + 1, 27, "13", "", "")
+                                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", LngIndex + 1, enumCOAValidation.MAXNODECIMAL, "13", "", "")
                                                     pf_ImportCurrencyExcelValidation = False
                                                     blnRequireField = False
                                                 End If
@@ -476,7 +476,7 @@ Public Class clsAutomationCurrencySchedule
                                         End If
                                     Else
                                         ' Closing rate field is null
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", LngIndex + 1, 0, "Closing Rate", "", "") ' used to validate combined fields
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", LngIndex + 1, enumCOAValidation.IsMissing, "Closing Rate", "", "") ' used to validate combined fields
                                         pf_ImportCurrencyExcelValidation = False
                                         blnRequireField = False
                                     End If
@@ -484,20 +484,20 @@ Public Class clsAutomationCurrencySchedule
                                     'Validate Average Rate is not number
                                     If Not FMergeBusiness.clsExtended.IsDBStrNull(.Rows(LngIndex)("AverageRate")) = "" Then
                                         If Not IsNumeric(.Rows(LngIndex)("AverageRate")) Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", LngIndex + 1, 3, "", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", LngIndex + 1, enumCOAValidation.NotNumeric, "", "", "")
                                             pf_ImportCurrencyExcelValidation = False
                                             blnRequireField = False
                                         Else
                                             'Average rate has negative number
                                             If FMergeBusiness.clsExtended.IsDBNumberNull(.Rows(LngIndex)("AverageRate")) < 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", LngIndex + 1, 24, "", "", "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", LngIndex + 1, enumCOAValidation.OnlyPositiveAmount, "", "", "")
                                                 pf_ImportCurrencyExcelValidation = False
                                                 blnRequireField = False
                                             End If
 
                                             'Average rate has zero
                                             If FMergeBusiness.clsExtended.IsDBNumberNull(.Rows(LngIndex)("AverageRate")) = 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", LngIndex + 1, 28, "", "", "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", LngIndex + 1, enumCOAValidation.NOEXCHANGERATE0, "", "", "")
                                                 pf_ImportCurrencyExcelValidation = False
                                                 blnRequireField = False
                                             End If
@@ -506,7 +506,7 @@ Public Class clsAutomationCurrencySchedule
                                             Dim strTransactionAmount As String() = Trim(FMergeBusiness.clsExtended.IsDBStrNull(.Rows(LngIndex)("AverageRate"))).Split(".")
                                             If strTransactionAmount.Length > 1 Then
                                                 If strTransactionAmount(1).Length() > 13 Then
-                                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", LngIndex + 1, 27, "13", "", "")
+                                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", LngIndex + 1, enumCOAValidation.MAXNODECIMAL, "13", "", "")
                                                     pf_ImportCurrencyExcelValidation = False
                                                     blnRequireField = False
                                                 End If
@@ -514,7 +514,7 @@ Public Class clsAutomationCurrencySchedule
                                         End If
                                     Else
                                         ' Average rate field is null
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", LngIndex + 1, 0, "Average Rate", "", "") ' used to validate combined fields
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", LngIndex + 1, enumCOAValidation.IsMissing, "Average Rate", "", "") ' used to validate combined fields
                                         pf_ImportCurrencyExcelValidation = False
                                         blnRequireField = False
                                     End If

@@ -579,7 +579,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                     ' function, type 0 goes with missing values, 2 with length
                                     ' limits, 9 with embedded spaces, 4 with a leading space
                                     ' and 26 with a trailing space.
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, 0, "Conversion Rule Code", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, enumCOAValidation.IsMissing, "Conversion Rule Code", sOriWorksheetName, "")
 
                                     pf_ImportNTFSNotesCNVExcelValidation = False
                                     blnValidated = False
@@ -592,7 +592,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                     'CONVERSION RULE CODE LIMIT 8 CHARACTERS
                                     If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("ConversionCode")).Length > 8 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, 2, "eight (8)", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, enumCOAValidation.MaxNoFigures, "eight (8)", sOriWorksheetName, "")
 
                                         pf_ImportNTFSNotesCNVExcelValidation = False
                                         blnValidated = False
@@ -618,7 +618,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                 'CONVERSION RULE DESC MANDATORY CHECKING
                                 If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("ConversionDesc")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, 0, "Conversion Rule Description", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, enumCOAValidation.IsMissing, "Conversion Rule Description", sOriWorksheetName, "")
 
                                     pf_ImportNTFSNotesCNVExcelValidation = False
                                     blnValidated = False
@@ -629,7 +629,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                     'CONVERSION RULE DEC LIMIT TO 100 CHARACTERS
                                     If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("ConversionDesc")).Length > 100 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, 2, "hundred (100)", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", sOriWorksheetName, "")
                                         pf_ImportNTFSNotesCNVExcelValidation = False
                                         blnValidated = False
 
@@ -644,14 +644,14 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                         ' the cell.
                                         sCNVDesc = .Rows(intRowCount).Item("ConversionDesc").ToString.Substring(0, 1)
                                         If sCNVDesc = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, 4, "Conversion Rule Description", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, enumCOAValidation.DectectSpacePrefix, "Conversion Rule Description", sOriWorksheetName, "")
                                             pf_ImportNTFSNotesCNVExcelValidation = False
                                             blnValidated = False
                                         End If
 
                                         sCNVDesc = .Rows(intRowCount).Item("ConversionDesc").ToString.Substring(.Rows(intRowCount).Item("ConversionDesc").ToString.Length - 1, 1)
                                         If sCNVDesc = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, 26, "Conversion Rule Description", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, enumCOAValidation.DectectSpacePostfix, "Conversion Rule Description", sOriWorksheetName, "")
                                             pf_ImportNTFSNotesCNVExcelValidation = False
                                             blnValidated = False
                                         End If
@@ -661,7 +661,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                 If blnValidated = True Then
                                     'NTFS TEMPLATE CODE MANDATORY CHECKING
                                     If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Notes_Main_Code")).Length = 0 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, 0, "NTFS Template Code", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, enumCOAValidation.IsMissing, "NTFS Template Code", sOriWorksheetName, "")
 
                                         pf_ImportNTFSNotesCNVExcelValidation = False
                                         blnValidated = False
@@ -670,7 +670,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                     'NTFS TEMPLATE DESCRIPTIOM MANDATORY CHECKING
                                     If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Notes_Main_Description")).Length = 0 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", intRowCount + 1, 0, "NTFS Template Description", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", intRowCount + 1, enumCOAValidation.IsMissing, "NTFS Template Description", sOriWorksheetName, "")
 
                                         pf_ImportNTFSNotesCNVExcelValidation = False
                                         blnValidated = False
@@ -682,7 +682,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                 If blnValidated = True Then
                                     'TEMPLATE CONVERSION CODE MANDATORY CHECKING
                                     If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Code")).Length = 0 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, 0, "Template Conversion Code", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, enumCOAValidation.IsMissing, "Template Conversion Code", sOriWorksheetName, "")
 
                                         pf_ImportNTFSNotesCNVExcelValidation = False
                                         blnValidated = False
@@ -693,7 +693,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                         'STANDARD CODE LIMIT 8 CHARACTERS
                                         If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Code")).Length > 8 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, 2, "eight (8)", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, enumCOAValidation.MaxNoFigures, "eight (8)", sOriWorksheetName, "")
 
                                             pf_ImportNTFSNotesCNVExcelValidation = False
                                             blnValidated = False
@@ -715,7 +715,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                     'TEMPLATE CONVERSION DESC MANDATORY CHECKING
                                     If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Description")).Length = 0 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 0, "Template Conversion Description", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, enumCOAValidation.IsMissing, "Template Conversion Description", sOriWorksheetName, "")
 
                                         pf_ImportNTFSNotesCNVExcelValidation = False
                                         blnValidated = False
@@ -726,7 +726,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                         'STANDARD CODE LIMIT TO 100 CHARACTERS
                                         If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Description")).Length > 100 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 2, "hundred (100)", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", sOriWorksheetName, "")
                                             pf_ImportNTFSNotesCNVExcelValidation = False
                                             blnValidated = False
 
@@ -736,14 +736,14 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                         If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Description")).Length > 0 Then
                                             sDesc = .Rows(intRowCount).Item("Description").ToString.Substring(0, 1)
                                             If sDesc = " " Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 4, "Template Conversion Description", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, enumCOAValidation.DectectSpacePrefix, "Template Conversion Description", sOriWorksheetName, "")
                                                 pf_ImportNTFSNotesCNVExcelValidation = False
                                                 blnValidated = False
                                             End If
 
                                             sDesc = .Rows(intRowCount).Item("Description").ToString.Substring(.Rows(intRowCount).Item("Description").ToString.Length - 1, 1)
                                             If sDesc = " " Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 26, "Template Conversion Description", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, enumCOAValidation.DectectSpacePostfix, "Template Conversion Description", sOriWorksheetName, "")
                                                 pf_ImportNTFSNotesCNVExcelValidation = False
                                                 blnValidated = False
 
@@ -839,7 +839,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                     'CHECK IF CONV RULE CODE IS DUPLICATED
                                     If pclsAutomationNTFSNotesCNVCommon.gf_ValidatedNTFSConversionDuplicated(Trim(.Rows(intRowCount).Item("ConversionCode")), Trim(.Rows(intRowCount).Item("ConversionDesc"))) = True Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, 7, "Conversion Rule Setup", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, enumCOAValidation.UPDATEPROCESS, "Conversion Rule Setup", sOriWorksheetName, "")
 
                                         gf_ValidatedImportNTFSNotesCNVExcel = False
                                         blnValidated = False
@@ -852,7 +852,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                     If sNTFSConvCode = "" Then
                                         'CHECK IF CONV RULE DESC IS DUPLICATED
                                         If pclsAutomationNTFSNotesCNVCommon.gf_ValidatedNTFSConversionDescDuplicated(Trim(.Rows(intRowCount).Item("ConversionCode")), Trim(.Rows(intRowCount).Item("ConversionDesc"))) = True Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, 13, "Conversion Rule Setup", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "Conversion Rule Setup", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSNotesCNVExcel = False
                                             blnValidated = False
                                         End If
@@ -885,7 +885,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                             ' column A with type 11.
                                             sNTFSConvRuleCheck = dtblNTFSConversionRule.Select("Code = '" & sNTFSConvRuleCode & "' AND Description <> '" & sNTFSConvRuleDesc & "'")
                                             If sNTFSConvRuleCheck.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, 11, "Conversion Rule Setup", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "Conversion Rule Setup", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSNotesCNVExcel = False
                                                 blnValidated = False
                                             End If
@@ -906,7 +906,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                             ' with type 14.
                                             sNTFSConvRuleCheck = dtblNTFSConversionRule.Select("Code <> '" & sNTFSConvRuleCode & "' AND Description = '" & sNTFSConvRuleDesc & "'")
                                             If sNTFSConvRuleCheck.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, 14, "Conversion Rule Setup", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "Conversion Rule Setup", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSNotesCNVExcel = False
                                                 blnValidated = False
                                             End If
@@ -925,7 +925,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                     If pclsAutomationNTFSSubGroupExportExcl.gf_ValidatedNTFSTemplate(Trim(.Rows(intRowCount).Item("Notes_Main_Code")), Trim(.Rows(intRowCount).Item("Notes_Main_Description")), sNTFSCode) = False Then
 
 
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, 19, "NTFS Template", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, enumCOAValidation.RECORD_NOT_FOUND, "NTFS Template", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSNotesCNVExcel = False
                                         blnValidated = False
 
@@ -944,7 +944,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                     'CHECK IF CONV NOTES CODE IS DUPLICATED
                                     If gf_ValidatedConversionNotesDuplicated(Trim(.Rows(intRowCount).Item("ConversionCode")), Trim(.Rows(intRowCount).Item("ConversionDesc")), Trim(.Rows(intRowCount).Item("Code")), Trim(.Rows(intRowCount).Item("Description"))) = True Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, 7, "Template Conversion", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, enumCOAValidation.UPDATEPROCESS, "Template Conversion", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSNotesCNVExcel = False
                                         blnValidated = False
 
@@ -957,7 +957,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                         'CHECK IF CONV NOTES DESC IS DUPLICATED IF CODE IS CHANGED
                                         If gf_ValidatedConversionNotesDescDuplicated(Trim(.Rows(intRowCount).Item("ConversionCode")), Trim(.Rows(intRowCount).Item("ConversionDesc")), Trim(.Rows(intRowCount).Item("Code")), Trim(.Rows(intRowCount).Item("Description"))) = True Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 13, "Template Conversion", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "Template Conversion", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSNotesCNVExcel = False
                                             blnValidated = False
 
@@ -992,7 +992,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                             'CHECK IF CONV NOTES CODE IF DESC IS DIFFERENT
                                             sNTFSNotesCodeCheck = dtblNTFSNotesConversion.Select("ConversionCode = '" & sNTFSNotesCode & "' AND ConversionDesc = '" & sNTFSNotesDesc & "' AND Code = '" & sConversionCodeNoSpace & "' AND Description <> '" & sConversionDescNoSpace & "'")
                                             If sNTFSNotesCodeCheck.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, 11, "Template Conversion", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "Template Conversion", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSNotesCNVExcel = False
                                                 blnValidated = False
 
@@ -1022,7 +1022,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                             'CHECK IF CONV NOTES DESC EXIST IF CODE IS DIFFERENT
                                             sNTFSNotesCodeCheck = dtblNTFSNotesConversion.Select("ConversionCode = '" & sNTFSNotesCode & "' AND ConversionDesc = '" & sNTFSNotesDesc & "' AND Code <> '" & sConversionCodeNoSpace & "' AND Description = '" & sConversionDescNoSpace & "'")
                                             If sNTFSNotesCodeCheck.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 14, "Template Conversion", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "Template Conversion", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSNotesCNVExcel = False
                                                 blnValidated = False
 
@@ -1040,8 +1040,8 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                     ' reported. The error is logged in both column A and
                                     ' column C.
                                     If gf_ValidatedConversionNotesNotes(Trim(.Rows(intRowCount).Item("ConversionCode")), Trim(.Rows(intRowCount).Item("ConversionDesc")), sNTFSCode, sNTFSConvNotesCode) = True Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, 16, "RedundantTemplateConversion", sOriWorksheetName, "")
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, 16, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSNotesCNVExcel = False
                                         blnValidated = False
 
@@ -1067,8 +1067,8 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                         ' record.
                                         sNTFSNotesCodeCheck = dtblNTFSNotesConversion.Select("ConversionCode = '" & sNTFSNotesCode & "' AND ConversionDesc = '" & sNTFSNotesDesc & "' AND Fin_Notes_Code = '" & sNTFSCode & "'")
                                         If sNTFSNotesCodeCheck.Length > 0 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, 16, "RedundantTemplateConversion", sOriWorksheetName, "")
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, 16, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSNotesCNVExcel = False
                                             blnValidated = False
 

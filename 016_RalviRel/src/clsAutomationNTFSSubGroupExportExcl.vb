@@ -488,7 +488,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
                             'Validate NTFS Subgroup Export Exclusion Code
                             If clsExtended.IsDBStrNull(.Rows(i)("Code")).Length = 0 Then
-                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CStr(i + 1), 0, "NTFS Subgroup Export Exclusion Code", sOriWorksheetName, "")
+                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CStr(i + 1), enumCOAValidation.IsMissing, "NTFS Subgroup Export Exclusion Code", sOriWorksheetName, "")
                                 pf_ImportNTFSSubGrDataExclExcelValidation = False
                                 blnCheck = False
                             End If
@@ -497,7 +497,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                 ' For example, "EX 01" fails the space rule, and a nine-character
                                 ' code fails the length rule.
                                 If clsExtended.IsDBStrNull(.Rows(i)("Code")).Length > 8 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CStr(i + 1), 2, "eight (8)", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CStr(i + 1), enumCOAValidation.MaxNoFigures, "eight (8)", sOriWorksheetName, "")
                                     pf_ImportNTFSSubGrDataExclExcelValidation = False
                                     blnCheck = False
                                 End If
@@ -515,7 +515,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
                             'Validate NTFS Subgroup Export Exclusion Description
                             If clsExtended.IsDBStrNull(.Rows(i)("Description")).Length = 0 Then
-                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CStr(i + 1), 0, "NTFS Subgroup Export Exclusion Description", sOriWorksheetName, "")
+                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CStr(i + 1), enumCOAValidation.IsMissing, "NTFS Subgroup Export Exclusion Description", sOriWorksheetName, "")
                                 pf_ImportNTFSSubGrDataExclExcelValidation = False
                                 blnCheck = False
                             End If
@@ -523,7 +523,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
                             If clsExtended.IsDBStrNull(.Rows(i)("Description")) <> "" Then
                                 If clsExtended.IsDBStrNull(.Rows(i)("Description")).Length > 100 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CStr(i + 1), 2, "hundred (100)", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CStr(i + 1), enumCOAValidation.MaxNoFigures, "hundred (100)", sOriWorksheetName, "")
                                     pf_ImportNTFSSubGrDataExclExcelValidation = False
                                     blnCheck = False
                                 End If
@@ -535,14 +535,14 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                     ' fails the leading check and "Cash " the trailing one.
                                     Dim SpChar As String = .Rows(i)("Description").ToString.Substring(0, 1)
                                     If SpChar = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CStr(i + 1), 4, "NTFS Subgroup Export Exclusion Description", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CStr(i + 1), enumCOAValidation.DectectSpacePrefix, "NTFS Subgroup Export Exclusion Description", sOriWorksheetName, "")
                                         pf_ImportNTFSSubGrDataExclExcelValidation = False
                                         blnCheck = False
                                     End If
 
                                     SpChar = .Rows(i)("Description").ToString.Substring(.Rows(i)("Description").ToString.Length - 1, 1)
                                     If SpChar = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CStr(i + 1), 26, "NTFS Subgroup Export Exclusion Description", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CStr(i + 1), enumCOAValidation.DectectSpacePostfix, "NTFS Subgroup Export Exclusion Description", sOriWorksheetName, "")
                                         pf_ImportNTFSSubGrDataExclExcelValidation = False
                                         blnCheck = False
                                     End If
@@ -554,7 +554,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                             If blnCheck Then
                                 'Validate Conversion Rule Code
                                 If clsExtended.IsDBStrNull(.Rows(i)("ConversionCode")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CStr(i + 1), 0, "Conversion Rule Code", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CStr(i + 1), enumCOAValidation.IsMissing, "Conversion Rule Code", sOriWorksheetName, "")
                                     pf_ImportNTFSSubGrDataExclExcelValidation = False
                                     blnCheck = False
                                 End If
@@ -562,7 +562,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
                                 If clsExtended.IsDBStrNull(.Rows(i)("ConversionCode")) <> "" Then
                                     If clsExtended.IsDBStrNull(.Rows(i)("ConversionCode")).Length > 8 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CStr(i + 1), 2, "eight (8)", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CStr(i + 1), enumCOAValidation.MaxNoFigures, "eight (8)", sOriWorksheetName, "")
                                         pf_ImportNTFSSubGrDataExclExcelValidation = False
                                         blnCheck = False
                                     End If
@@ -579,7 +579,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
                                 'Validate Conversion Rule Description
                                 If clsExtended.IsDBStrNull(.Rows(i)("ConversionDesc")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CStr(i + 1), 0, "Conversion Rule Description", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CStr(i + 1), enumCOAValidation.IsMissing, "Conversion Rule Description", sOriWorksheetName, "")
                                     pf_ImportNTFSSubGrDataExclExcelValidation = False
                                     blnCheck = False
                                 End If
@@ -587,7 +587,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
                                 If clsExtended.IsDBStrNull(.Rows(i)("ConversionDesc")) <> "" Then
                                     If clsExtended.IsDBStrNull(.Rows(i)("ConversionDesc")).Length > 100 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CStr(i + 1), 2, "hundred (100)", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CStr(i + 1), enumCOAValidation.MaxNoFigures, "hundred (100)", sOriWorksheetName, "")
                                         pf_ImportNTFSSubGrDataExclExcelValidation = False
                                         blnCheck = False
                                     End If
@@ -596,14 +596,14 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                     If clsExtended.IsDBStrNull(.Rows(i)("ConversionDesc")).Length > 0 Then
                                         Dim SpChar As String = .Rows(i)("ConversionDesc").ToString.Substring(0, 1)
                                         If SpChar = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CStr(i + 1), 4, "Conversion Rule Description", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CStr(i + 1), enumCOAValidation.DectectSpacePrefix, "Conversion Rule Description", sOriWorksheetName, "")
                                             pf_ImportNTFSSubGrDataExclExcelValidation = False
                                             blnCheck = False
                                         End If
 
                                         SpChar = .Rows(i)("ConversionDesc").ToString.Substring(.Rows(i)("ConversionDesc").ToString.Length - 1, 1)
                                         If SpChar = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CStr(i + 1), 26, "Conversion Rule Description", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CStr(i + 1), enumCOAValidation.DectectSpacePostfix, "Conversion Rule Description", sOriWorksheetName, "")
                                             pf_ImportNTFSSubGrDataExclExcelValidation = False
                                             blnCheck = False
                                         End If
@@ -619,7 +619,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                             If blnCheck Then
                                 'Validate NTFS Template code
                                 If clsExtended.IsDBStrNull(.Rows(i)("TemplateCode")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CStr(i + 1), 0, "NTFS Template Code", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CStr(i + 1), enumCOAValidation.IsMissing, "NTFS Template Code", sOriWorksheetName, "")
                                     pf_ImportNTFSSubGrDataExclExcelValidation = False
                                     blnCheck = False
                                 End If
@@ -627,7 +627,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
                                 'Validate NTFS Template Description
                                 If clsExtended.IsDBStrNull(.Rows(i)("Template")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", CStr(i + 1), 0, "NTFS Template Description", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", CStr(i + 1), enumCOAValidation.IsMissing, "NTFS Template Description", sOriWorksheetName, "")
                                     pf_ImportNTFSSubGrDataExclExcelValidation = False
                                     blnCheck = False
                                 End If
@@ -637,7 +637,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                             If blnCheck Then
                                 'Validate NTFS Sub Category Code
                                 If clsExtended.IsDBStrNull(.Rows(i)("SubCategoryCode")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CStr(i + 1), 0, "NTFS Sub Category Code", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CStr(i + 1), enumCOAValidation.IsMissing, "NTFS Sub Category Code", sOriWorksheetName, "")
                                     pf_ImportNTFSSubGrDataExclExcelValidation = False
                                     blnCheck = False
                                 End If
@@ -645,7 +645,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
                                 'Validate NTFS Sub Category Description
                                 If clsExtended.IsDBStrNull(.Rows(i)("SubCategory")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", CStr(i + 1), 0, "NTFS Sub Category Description", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", CStr(i + 1), enumCOAValidation.IsMissing, "NTFS Sub Category Description", sOriWorksheetName, "")
                                     pf_ImportNTFSSubGrDataExclExcelValidation = False
                                     blnCheck = False
                                 End If
@@ -655,13 +655,13 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                             If blnCheck Then
                                 'Validate NTFS Sub Transaction Code
                                 If clsExtended.IsDBStrNull(.Rows(i)("SubTransactionCode")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "I", CStr(i + 1), 0, "NTFS Sub Transaction Code", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "I", CStr(i + 1), enumCOAValidation.IsMissing, "NTFS Sub Transaction Code", sOriWorksheetName, "")
                                     pf_ImportNTFSSubGrDataExclExcelValidation = False
                                 End If
 
                                 'Validate NTFS Sub Transaction Description
                                 If clsExtended.IsDBStrNull(.Rows(i)("SubTransaction")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "J", CStr(i + 1), 0, "NTFS Sub Transaction Description", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "J", CStr(i + 1), enumCOAValidation.IsMissing, "NTFS Sub Transaction Description", sOriWorksheetName, "")
                                     pf_ImportNTFSSubGrDataExclExcelValidation = False
                                 End If
                                 'End: Validate NTFS Sub Transaction Code
@@ -747,7 +747,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                 ' and another code with the same description, marked on B.
                                 If sDataExclExpCode = "" Then
                                     If gf_ValidatedNTFSGrpExclDuplicated(Trim(.Rows(iCnt)("Code")), Trim(.Rows(iCnt)("Description"))) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CStr(iCnt + 1), 7, "NTFS Subgroup Export Exclusion", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CStr(iCnt + 1), enumCOAValidation.UPDATEPROCESS, "NTFS Subgroup Export Exclusion", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSSubGrDataExclExcel = False
                                         blnCheck = False
                                     End If
@@ -758,7 +758,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                     'check duplicate NTFS Subgroup Export Exclusion Code with diff desc
                                     If sDataExclExpCode = "" Then
                                         If gf_ValidatedNTFSGrpExclDescDuplicated(Trim(.Rows(iCnt)("Code")), Trim(.Rows(iCnt)("Description"))) Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CStr(iCnt + 1), 13, "NTFS Subgroup Export Exclusion", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CStr(iCnt + 1), enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "NTFS Subgroup Export Exclusion", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSSubGrDataExclExcel = False
                                             blnCheck = False
                                         End If
@@ -782,7 +782,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                             rows = dtblNTFSSubGrDataExclDetail.Select("Code = '" & sCodeMain & "' AND Description <> '" & sDescriptionMain & "'")
 
                                             If rows.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CStr(iCnt + 1), 11, "NTFS Subgroup Export Exclusion", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", CStr(iCnt + 1), enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "NTFS Subgroup Export Exclusion", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSSubGrDataExclExcel = False
                                                 blnCheck = False
                                             End If
@@ -805,7 +805,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                             rows = dtblNTFSSubGrDataExclDetail.Select("Code <> '" & sCodeMain & "' AND Description = '" & sDescriptionMain & "'")
 
                                             If rows.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CStr(iCnt + 1), 14, "NTFS Subgroup Export Exclusion", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", CStr(iCnt + 1), enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "NTFS Subgroup Export Exclusion", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSSubGrDataExclExcel = False
                                                 blnCheck = False
                                             End If
@@ -822,7 +822,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                     pclsAutomationNTFSNotesCNVCommon.gf_ValidatedNTFSConversion(Trim(.Rows(iCnt)("ConversionCode")), Trim(.Rows(iCnt)("ConversionDesc")), sConversionRuleCode)
                                     If sConversionRuleCode = "" Then
                                         If pclsAutomationNTFSNotesCNVCommon.gf_ValidatedNTFSConversionDuplicated(Trim(.Rows(iCnt)("ConversionCode")), Trim(.Rows(iCnt)("ConversionDesc"))) Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CStr(iCnt + 1), 7, "Conversion Rule Setup", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CStr(iCnt + 1), enumCOAValidation.UPDATEPROCESS, "Conversion Rule Setup", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSSubGrDataExclExcel = False
                                             blnCheck = False
                                         End If
@@ -834,7 +834,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                     'check duplicate Conversion Rule Code with diff desc
                                     If sConversionRuleCode = "" Then
                                         If pclsAutomationNTFSNotesCNVCommon.gf_ValidatedNTFSConversionDescDuplicated(Trim(.Rows(iCnt)("ConversionCode")), Trim(.Rows(iCnt)("ConversionDesc"))) Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CStr(iCnt + 1), 13, "Conversion Rule Setup", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CStr(iCnt + 1), enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "Conversion Rule Setup", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSSubGrDataExclExcel = False
                                             blnCheck = False
                                         End If
@@ -855,7 +855,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                             rows1 = dtblNTFSConversionRule.Select("Code = '" & sCodeConv & "' AND Description <> '" & sDescriptionConv & "'")
 
                                             If rows1.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CStr(iCnt + 1), 11, "Conversion Rule Setup", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CStr(iCnt + 1), enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "Conversion Rule Setup", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSSubGrDataExclExcel = False
                                                 blnCheck = False
                                             End If
@@ -874,7 +874,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                             rows7 = dtblNTFSConversionRule.Select("Code <> '" & sCodeConv & "' AND Description = '" & sDescriptionConv & "'")
 
                                             If rows7.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CStr(iCnt + 1), 14, "Conversion Rule Setup", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", CStr(iCnt + 1), enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "Conversion Rule Setup", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSSubGrDataExclExcel = False
                                                 blnCheck = False
                                             End If
@@ -888,7 +888,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                 If blnCheck Then
                                     'NTFS Template
                                     If Not gf_ValidatedNTFSTemplate(Trim(.Rows(iCnt)("TemplateCode")), Trim(.Rows(iCnt)("Template")), sTemplateCode) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CStr(iCnt + 1), 19, "NTFS Template", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CStr(iCnt + 1), enumCOAValidation.RECORD_NOT_FOUND, "NTFS Template", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSSubGrDataExclExcel = False
                                         blnCheck = False
                                     End If
@@ -900,8 +900,8 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                 If blnCheck Then
                                     'check NTFS Template & Notes conversion
                                     If gf_ValidatedExclConversionNotes(Trim(.Rows(iCnt)("ConversionCode")), Trim(.Rows(iCnt)("ConversionDesc")), sTemplateCode, sDataExclExpCode) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CStr(iCnt + 1), 16, "RedundantTemplateConversion", sOriWorksheetName, "")
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CStr(iCnt + 1), 16, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CStr(iCnt + 1), enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CStr(iCnt + 1), enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSSubGrDataExclExcel = False
                                         blnCheck = False
                                     End If
@@ -930,8 +930,8 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                         rows2 = dtblNTFSSubGrDataExclMain.Select("Code <> '" & sCode & "' AND Description <> '" & sDescription & "' AND ConversionCode = '" & sConversionCode & "' AND ConversionDesc = '" & sConversionDesc & "' AND Fin_Notes_Code = '" & sTemplateCode & "'")
 
                                         If rows2.Length > 0 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CStr(iCnt + 1), 16, "RedundantTemplateConversion", sOriWorksheetName, "")
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CStr(iCnt + 1), 16, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", CStr(iCnt + 1), enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", CStr(iCnt + 1), enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSSubGrDataExclExcel = False
                                             blnCheck = False
                                         End If
@@ -942,7 +942,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
 
                                     'NTFS Sub Category
                                     If Not gf_ValidatedNTFSSubCat(Trim(.Rows(iCnt)("SubCategoryCode")), Trim(.Rows(iCnt)("SubCategory")), sSubCategoryCode) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CStr(iCnt + 1), 19, "NTFS Sub Category", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", CStr(iCnt + 1), enumCOAValidation.RECORD_NOT_FOUND, "NTFS Sub Category", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSSubGrDataExclExcel = False
                                         blnCheck = False
                                     End If
@@ -964,7 +964,7 @@ Public Class clsAutomationNTFSSubGroupExportExcl
                                 If blnCheck Then
                                     'NTFS Subtransaction
                                     If Not gf_ValidatedNTFSSubTranx(Trim(.Rows(iCnt)("SubTransactionCode")), Trim(.Rows(iCnt)("SubTransaction")), sSubTranxCode) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "I", CStr(iCnt + 1), 19, "NTFS Sub Transaction", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "I", CStr(iCnt + 1), enumCOAValidation.RECORD_NOT_FOUND, "NTFS Sub Transaction", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSSubGrDataExclExcel = False
                                         blnCheck = False
                                     End If

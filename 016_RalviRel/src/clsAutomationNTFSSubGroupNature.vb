@@ -523,7 +523,7 @@ Public Class clsAutomationNTFSSubGroupNature
                             'Validate CODE are not blank
                             If IsDBStrNull(.Rows(iLoop)("Code")).Length = 0 Then
                                 pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, _
-                                                            "A", (iLoop + 1), 0, _
+                                                            "A", (iLoop + 1), enumCOAValidation.IsMissing, _
                                                             "NTFS Subgroup Export Nature Code", sOriWorksheetName, "")
                                 blnIsImportOk = False
                                 blnIsValidate = False
@@ -535,7 +535,7 @@ Public Class clsAutomationNTFSSubGroupNature
                             If IsDBStrNull(.Rows(iLoop)("Code")) <> "" Then
                                 If IsDBStrNull(.Rows(iLoop)("Code")).Length > 8 Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, _
-                                                                        "A", (iLoop + 1), 2, _
+                                                                        "A", (iLoop + 1), enumCOAValidation.MaxNoFigures, _
                                                                         "eight (8)", sOriWorksheetName, "")
                                     blnIsImportOk = False
                                     blnIsValidate = False
@@ -559,7 +559,7 @@ Public Class clsAutomationNTFSSubGroupNature
 
                             If IsDBStrNull(.Rows(iLoop)("Description")).Length = 0 Then
                                 pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", _
-                                                            (iLoop + 1), 0, "NTFS Subgroup Export Nature Description", sOriWorksheetName, "")
+                                                            (iLoop + 1), enumCOAValidation.IsMissing, "NTFS Subgroup Export Nature Description", sOriWorksheetName, "")
                                 blnIsImportOk = False
                                 blnIsValidate = False
                             End If
@@ -570,7 +570,7 @@ Public Class clsAutomationNTFSSubGroupNature
                             If IsDBStrNull(.Rows(iLoop)("Description")) <> "" Then
                                 If IsDBStrNull(.Rows(iLoop)("Description")).Length > 100 Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", _
-                                                                (iLoop + 1), 2, _
+                                                                (iLoop + 1), enumCOAValidation.MaxNoFigures, _
                                                                 "hundred (100)", sOriWorksheetName, "")
                                     blnIsImportOk = False
                                     blnIsValidate = False
@@ -583,7 +583,7 @@ Public Class clsAutomationNTFSSubGroupNature
 
                                 If strDescription = " " Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", _
-                                                                    (iLoop + 1), 4, _
+                                                                    (iLoop + 1), enumCOAValidation.DectectSpacePrefix, _
                                                                     "NTFS Subgroup Export Nature Description", sOriWorksheetName, "")
                                     blnIsImportOk = False
                                     blnIsValidate = False
@@ -596,7 +596,7 @@ Public Class clsAutomationNTFSSubGroupNature
 
                                 If strDescription = " " Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", _
-                                                                    (iLoop + 1), 26, _
+                                                                    (iLoop + 1), enumCOAValidation.DectectSpacePostfix, _
                                                                     "NTFS Subgroup Export Nature Description", sOriWorksheetName, "")
                                     blnIsImportOk = False
                                     blnIsValidate = False
@@ -613,7 +613,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                 ' code, and no space at either end of the description.
                                 If IsDBStrNull(.Rows(iLoop)("ConversionCode")).Length = 0 Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", _
-                                                                (iLoop + 1), 0, _
+                                                                (iLoop + 1), enumCOAValidation.IsMissing, _
                                                                 "Conversion Rule Code", sOriWorksheetName, "")
                                     blnIsImportOk = False
                                     blnIsValidate = False
@@ -623,7 +623,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                 If IsDBStrNull(.Rows(iLoop)("ConversionCode")) <> "" Then
                                     If IsDBStrNull(.Rows(iLoop)("ConversionCode")).Length > 8 Then
                                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", _
-                                                                            (iLoop + 1), 2, _
+                                                                            (iLoop + 1), enumCOAValidation.MaxNoFigures, _
                                                                             "eight (8)", sOriWorksheetName, "")
                                         blnIsImportOk = False
                                         blnIsValidate = False
@@ -643,7 +643,7 @@ Public Class clsAutomationNTFSSubGroupNature
 
                                 If IsDBStrNull(.Rows(iLoop)("ConversionDesc")).Length = 0 Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", _
-                                                                (iLoop + 1), 0, "Conversion Rule Description", sOriWorksheetName, "")
+                                                                (iLoop + 1), enumCOAValidation.IsMissing, "Conversion Rule Description", sOriWorksheetName, "")
                                     blnIsImportOk = False
                                     blnIsValidate = False
                                 End If
@@ -651,7 +651,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                 If IsDBStrNull(.Rows(iLoop)("ConversionDesc")) <> "" Then
                                     If IsDBStrNull(.Rows(iLoop)("ConversionDesc")).Length > 100 Then
                                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", _
-                                                                    (iLoop + 1), 2, _
+                                                                    (iLoop + 1), enumCOAValidation.MaxNoFigures, _
                                                                     "hundred (100)", sOriWorksheetName, "")
                                         blnIsImportOk = False
                                         blnIsValidate = False
@@ -663,7 +663,7 @@ Public Class clsAutomationNTFSSubGroupNature
 
                                         If strConversionDesc = " " Then
                                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", _
-                                                                            (iLoop + 1), 4, _
+                                                                            (iLoop + 1), enumCOAValidation.DectectSpacePrefix, _
                                                                             "Conversion Rule Description", sOriWorksheetName, "")
                                             blnIsImportOk = False
                                             blnIsValidate = False
@@ -674,7 +674,7 @@ Public Class clsAutomationNTFSSubGroupNature
 
                                         If strConversionDesc = " " Then
                                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", _
-                                                                            (iLoop + 1), 26, _
+                                                                            (iLoop + 1), enumCOAValidation.DectectSpacePostfix, _
                                                                             "Conversion Rule Description", sOriWorksheetName, "")
                                             blnIsImportOk = False
                                             blnIsValidate = False
@@ -691,14 +691,14 @@ Public Class clsAutomationNTFSSubGroupNature
                                 ' exist and fit together is checked in the second pass.
                                 If IsDBStrNull(.Rows(iLoop)("TemplateCode")).Length = 0 Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", _
-                                                                (iLoop + 1), 0, "NTFS Template Code", sOriWorksheetName, "")
+                                                                (iLoop + 1), enumCOAValidation.IsMissing, "NTFS Template Code", sOriWorksheetName, "")
                                     blnIsImportOk = False
                                     blnIsValidate = False
                                 End If
 
                                 If IsDBStrNull(.Rows(iLoop)("Template")).Length = 0 Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", _
-                                                                (iLoop + 1), 0, "NTFS Template Description", sOriWorksheetName, "")
+                                                                (iLoop + 1), enumCOAValidation.IsMissing, "NTFS Template Description", sOriWorksheetName, "")
                                     blnIsImportOk = False
                                     blnIsValidate = False
                                 End If
@@ -710,13 +710,13 @@ Public Class clsAutomationNTFSSubGroupNature
                             If blnIsValidate = True Then
                                 If IsDBStrNull(.Rows(iLoop)("SubCategoryCode")).Length = 0 Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", _
-                                                                (iLoop + 1), 0, "NTFS Sub Category Code", sOriWorksheetName, "")
+                                                                (iLoop + 1), enumCOAValidation.IsMissing, "NTFS Sub Category Code", sOriWorksheetName, "")
                                     blnIsImportOk = False
                                     blnIsValidate = False
                                 End If
                                 If IsDBStrNull(.Rows(iLoop)("SubCategory")).Length = 0 Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", _
-                                                                (iLoop + 1), 0, "NTFS Sub Category Description", sOriWorksheetName, "")
+                                                                (iLoop + 1), enumCOAValidation.IsMissing, "NTFS Sub Category Description", sOriWorksheetName, "")
                                     blnIsImportOk = False
                                     blnIsValidate = False
                                 End If
@@ -727,13 +727,13 @@ Public Class clsAutomationNTFSSubGroupNature
                             If blnIsValidate = True Then
                                 If IsDBStrNull(.Rows(iLoop)("SubTransactionCode")).Length = 0 Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "I", _
-                                                                (iLoop + 1), 0, "NTFS Sub Transaction Code", sOriWorksheetName, "")
+                                                                (iLoop + 1), enumCOAValidation.IsMissing, "NTFS Sub Transaction Code", sOriWorksheetName, "")
                                     blnIsImportOk = False
                                 End If
 
                                 If IsDBStrNull(.Rows(iLoop)("SubTransaction")).Length = 0 Then
                                     pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "J", _
-                                                                (iLoop + 1), 0, "NTFS Sub Transaction Description", sOriWorksheetName, "")
+                                                                (iLoop + 1), enumCOAValidation.IsMissing, "NTFS Sub Transaction Description", sOriWorksheetName, "")
                                     blnIsImportOk = False
                                 End If
 
@@ -820,7 +820,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                 If strFin_Notes_Export_Nature_Code = "" Then
                                     If gf_ValidatedNTFSGrpNatureDuplicated(Trim(.Rows(iLoop)("Code")), Trim(.Rows(iLoop)("Description"))) = True Then
                                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", _
-                                        (iLoop + 1), 7, "NTFS Subgroup Export Nature", sOriWorksheetName, "")
+                                        (iLoop + 1), enumCOAValidation.UPDATEPROCESS, "NTFS Subgroup Export Nature", sOriWorksheetName, "")
                                         blnIsImportOk = False
                                         blnIsValidate = False
                                     End If
@@ -833,7 +833,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                     If strFin_Notes_Export_Nature_Code = "" Then
                                         If gf_ValidatedNTFSGrpNatureDescDuplicated(Trim(.Rows(iLoop)("Code")), Trim(.Rows(iLoop)("Description"))) = True Then
                                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", _
-                                            (iLoop + 1), 13, "NTFS Subgroup Export Nature", sOriWorksheetName, "")
+                                            (iLoop + 1), enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "NTFS Subgroup Export Nature", sOriWorksheetName, "")
                                             blnIsImportOk = False
                                             blnIsValidate = False
                                         End If
@@ -862,7 +862,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                             dr = dtblNTFSSubGrDataNatureDetail.Select("Code = '" & strCode_NTFSSubGroupExportNatureMain & "' AND Description <> '" & strDesc_NTFSSubGroupExportNatureMain & "'")
                                             If dr.Length > 0 Then
                                                 pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", _
-                                                                    (iLoop + 1), 11, "NTFS Subgroup Export Nature", sOriWorksheetName, "")
+                                                                    (iLoop + 1), enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "NTFS Subgroup Export Nature", sOriWorksheetName, "")
                                                 blnIsImportOk = False
                                                 blnIsValidate = False
                                             End If
@@ -884,7 +884,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                             dr = dtblNTFSSubGrDataNatureDetail.Select("Code <> '" & strCode_NTFSSubGroupExportNatureMain & "' AND Description = '" & strDesc_NTFSSubGroupExportNatureMain & "'")
                                             If dr.Length > 0 Then
                                                 pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", _
-                                                                    (iLoop + 1), 14, "NTFS Subgroup Export Nature", sOriWorksheetName, "")
+                                                                    (iLoop + 1), enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "NTFS Subgroup Export Nature", sOriWorksheetName, "")
                                                 blnIsImportOk = False
                                                 blnIsValidate = False
                                             End If
@@ -908,7 +908,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                     If strFin_Notes_Conversion_Code = "" Then
                                         If pclsAutomationNTFSNotesCNVCommon.gf_ValidatedNTFSConversionDuplicated(Trim(.Rows(iLoop)("ConversionCode")), Trim(.Rows(iLoop)("ConversionDesc"))) = True Then
                                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", _
-                                            (iLoop + 1), 7, "Conversion Rule Setup", sOriWorksheetName, "")
+                                            (iLoop + 1), enumCOAValidation.UPDATEPROCESS, "Conversion Rule Setup", sOriWorksheetName, "")
                                             blnIsImportOk = False
                                             blnIsValidate = False
                                         End If
@@ -919,7 +919,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                     If strFin_Notes_Conversion_Code = "" Then
                                         If pclsAutomationNTFSNotesCNVCommon.gf_ValidatedNTFSConversionDescDuplicated(Trim(.Rows(iLoop)("ConversionCode")), Trim(.Rows(iLoop)("ConversionDesc"))) = True Then
                                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", _
-                                                                                            (iLoop + 1), 13, "Conversion Rule Setup", sOriWorksheetName, "")
+                                                                                            (iLoop + 1), enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "Conversion Rule Setup", sOriWorksheetName, "")
 
                                             blnIsImportOk = False
                                             blnIsValidate = False
@@ -943,7 +943,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                                     "' AND Description <> '" & strDesc_CNVRule & "'")
                                             If dr.Length > 0 Then
                                                 pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", _
-                                                                        (iLoop + 1), 11, "Conversion Rule Setup", sOriWorksheetName, "")
+                                                                        (iLoop + 1), enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "Conversion Rule Setup", sOriWorksheetName, "")
                                                 blnIsImportOk = False
                                                 blnIsValidate = False
                                             End If
@@ -966,7 +966,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                                     "' AND Description = '" & strDesc_CNVRule & "'")
                                             If dr.Length > 0 Then
                                                 pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", _
-                                                                        (iLoop + 1), 14, "Conversion Rule Setup", sOriWorksheetName, "")
+                                                                        (iLoop + 1), enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "Conversion Rule Setup", sOriWorksheetName, "")
                                                 blnIsImportOk = False
                                                 blnIsValidate = False
                                             End If
@@ -984,7 +984,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                     ' passes.
                                     If pclsAutomationNTFSSubGroupExportExcl.gf_ValidatedNTFSTemplate(Trim(.Rows(iLoop)("TemplateCode")), Trim(.Rows(iLoop)("Template")), strFin_Notes_Code) = False Then
                                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", _
-                                        (iLoop + 1), 19, "NTFS Template", sOriWorksheetName, "")
+                                        (iLoop + 1), enumCOAValidation.RECORD_NOT_FOUND, "NTFS Template", sOriWorksheetName, "")
                                         blnIsImportOk = False
                                         blnIsValidate = False
                                     End If
@@ -997,9 +997,9 @@ Public Class clsAutomationNTFSSubGroupNature
                                 If blnIsValidate = True Then
                                     If gf_ValidatedNatureConversionNotes(Trim(.Rows(iLoop)("ConversionCode")), Trim(.Rows(iLoop)("ConversionDesc")), strFin_Notes_Code, strFin_Notes_Export_Nature_Code) = True Then
                                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", _
-                                        (iLoop + 1), 16, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                        (iLoop + 1), enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
 
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (iLoop + 1), 16, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (iLoop + 1), enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
                                         blnIsImportOk = False
                                         blnIsValidate = False
                                     End If
@@ -1031,8 +1031,8 @@ Public Class clsAutomationNTFSSubGroupNature
                                                                                 "' AND Fin_Notes_Code = '" & strFin_Notes_Code & "'")
                                         If dr.Length > 0 Then
                                             pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", _
-                                            (iLoop + 1), 16, "RedundantTemplateConversion", sOriWorksheetName, "")
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (iLoop + 1), 16, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                            (iLoop + 1), enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (iLoop + 1), enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
                                             blnIsImportOk = False
                                             blnIsValidate = False
                                         End If
@@ -1044,7 +1044,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                     If pclsAutomationNTFSSubGroupExportExcl.gf_ValidatedNTFSSubCat(Trim(.Rows(iLoop)("SubCategoryCode")), Trim(.Rows(iLoop)("SubCategory")), strFin_Notes_SubCategory_Code) = False Then
 
                                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", _
-                                        (iLoop + 1), 19, "NTFS Sub Category", sOriWorksheetName, "")
+                                        (iLoop + 1), enumCOAValidation.RECORD_NOT_FOUND, "NTFS Sub Category", sOriWorksheetName, "")
                                         blnIsImportOk = False
                                         blnIsValidate = False
                                     End If
@@ -1066,7 +1066,7 @@ Public Class clsAutomationNTFSSubGroupNature
                                 If blnIsValidate = True Then
                                     If pclsAutomationNTFSSubGroupExportExcl.gf_ValidatedNTFSSubTranx(Trim(.Rows(iLoop)("SubTransactionCode")), Trim(.Rows(iLoop)("SubTransaction")), strFin_Notes_SubTranx_Code) = False Then
                                         pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "I", _
-                                            (iLoop + 1), 19, "NTFS Sub Transaction", sOriWorksheetName, "")
+                                            (iLoop + 1), enumCOAValidation.RECORD_NOT_FOUND, "NTFS Sub Transaction", sOriWorksheetName, "")
                                         blnIsImportOk = False
                                         blnIsValidate = False
                                     End If

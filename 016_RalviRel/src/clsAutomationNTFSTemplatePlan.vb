@@ -370,7 +370,7 @@ Public Class clsAutomationNTFSTemplatePlan
                             If clsExtended.IsDBStrNull(.Rows(intCtr)("Code")).Length = 0 Then
                                 ' Rows are reported with intCtr + 1, a one-based count of data
                                 ' rows.
-                                Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intCtr + 1, 0, "NTFS Template Pack Code", _
+                                Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intCtr + 1, enumCOAValidation.IsMissing, "NTFS Template Pack Code", _
                                 sOriWorksheetName, "")
                                 pf_ImportNTFSTemplatePackExcelValidation = False
                                 bflag = False
@@ -379,7 +379,7 @@ Public Class clsAutomationNTFSTemplatePlan
                             ' For example, " AB" fails on the space rule.
                             If Not clsExtended.IsDBStrNull(.Rows(intCtr)("Code")) = "" Then
                                 If clsExtended.IsDBStrNull(.Rows(intCtr)("Code")).Length > 8 Then
-                                    Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intCtr + 1, 2, "eight (8)", _
+                                    Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intCtr + 1, enumCOAValidation.MaxNoFigures, "eight (8)", _
                                      sOriWorksheetName, "")
                                     pf_ImportNTFSTemplatePackExcelValidation = False
                                     bflag = False
@@ -397,14 +397,14 @@ Public Class clsAutomationNTFSTemplatePlan
 
                             'M_NotesV2_TemplatePlan->Description
                             If clsExtended.IsDBStrNull(.Rows(intCtr)("Description")).Length = 0 Then
-                                Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intCtr + 1, 0, "NTFS Template Pack Description", _
+                                Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intCtr + 1, enumCOAValidation.IsMissing, "NTFS Template Pack Description", _
                                 sOriWorksheetName, "")
                                 pf_ImportNTFSTemplatePackExcelValidation = False
                                 bflag = False
                             End If
                             If Not clsExtended.IsDBStrNull(.Rows(intCtr)("Description")) = "" Then
                                 If clsExtended.IsDBStrNull(.Rows(intCtr)("Description")).Length > 100 Then
-                                    Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intCtr + 1, 2, "hundred (100)", _
+                                    Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intCtr + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", _
                                     sOriWorksheetName, "")
                                     pf_ImportNTFSTemplatePackExcelValidation = False
                                     bflag = False
@@ -415,14 +415,14 @@ Public Class clsAutomationNTFSTemplatePlan
                             If clsExtended.IsDBStrNull(.Rows(intCtr)("Description")).Length > 0 Then
                                 sDesc = .Rows(intCtr)("Description").ToString.Substring(0, 1)
                                 If sDesc = " " Then
-                                    Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intCtr + 1, 4, "NTFS Template Pack Description", _
+                                    Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intCtr + 1, enumCOAValidation.DectectSpacePrefix, "NTFS Template Pack Description", _
                                     sOriWorksheetName, "")
                                     pf_ImportNTFSTemplatePackExcelValidation = False
                                     bflag = False
                                 End If
                                 sDesc = .Rows(intCtr)("Description").ToString.Substring(.Rows(intCtr)("Description").ToString.Length - 1, 1)
                                 If sDesc = " " Then
-                                    Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intCtr + 1, 26, "NTFS Template Pack Description", _
+                                    Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intCtr + 1, enumCOAValidation.DectectSpacePostfix, "NTFS Template Pack Description", _
                                     sOriWorksheetName, "")
                                     pf_ImportNTFSTemplatePackExcelValidation = False
                                     bflag = False
@@ -432,7 +432,7 @@ Public Class clsAutomationNTFSTemplatePlan
                             'M_NotesV2_TemplatePlan_Detail->Notes_Main_Code
                             If bflag Then
                                 If clsExtended.IsDBStrNull(.Rows(intCtr)("Notes_Main_Code")).Length = 0 Then
-                                    Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intCtr + 1, 0, "NTFS Template Code", _
+                                    Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intCtr + 1, enumCOAValidation.IsMissing, "NTFS Template Code", _
                                     sOriWorksheetName, "")
                                     pf_ImportNTFSTemplatePackExcelValidation = False
                                     bflag = False
@@ -440,7 +440,7 @@ Public Class clsAutomationNTFSTemplatePlan
 
                                 'M_NotesV2_TemplatePlan_Detail->Notes_Main_Description
                                 If clsExtended.IsDBStrNull(.Rows(intCtr)("Notes_Main_Description")).Length = 0 Then
-                                    Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", intCtr + 1, 0, "NTFS Template Description", _
+                                    Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", intCtr + 1, enumCOAValidation.IsMissing, "NTFS Template Description", _
                                     sOriWorksheetName, "")
                                     pf_ImportNTFSTemplatePackExcelValidation = False
                                     bflag = False
@@ -513,7 +513,7 @@ Public Class clsAutomationNTFSTemplatePlan
                                 If sFin_Notes_TemplatePlan_Code = "" Then
                                     'Validating Duplicated NTFS Template Pack Code
                                     If gf_ValidatedNTFSTemplatePackDuplicated(Trim(.Rows(intCtr)("Code")), Trim(.Rows(intCtr)("Description"))) Then
-                                        Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intCtr + 1, 7, "NTFS Template Pack", _
+                                        Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intCtr + 1, enumCOAValidation.UPDATEPROCESS, "NTFS Template Pack", _
                                         sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSTemplatePackExcel = False
                                         bflag = False
@@ -524,7 +524,7 @@ Public Class clsAutomationNTFSTemplatePlan
                                 If bflag Then
                                     If sFin_Notes_TemplatePlan_Code = "" Then
                                         If gf_ValidatedNTFSTemplatePackDescDuplicated(Trim(.Rows(intCtr)("Code")), Trim(.Rows(intCtr)("Description"))) Then
-                                            Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intCtr + 1, 13, "NTFS Template Pack", _
+                                            Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intCtr + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "NTFS Template Pack", _
                                             sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSTemplatePackExcel = False
                                             bflag = False
@@ -546,7 +546,7 @@ Public Class clsAutomationNTFSTemplatePlan
                                             drValidate = dtblNTFSTemplatePackMain.Select("Code = '" & sCode & "' AND Description <> '" & sDescription & "'")
 
                                             If drValidate.Length > 0 Then
-                                                Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intCtr + 1, 11, "NTFS Template Pack", _
+                                                Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intCtr + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "NTFS Template Pack", _
                                                                         sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSTemplatePackExcel = False
                                                 bflag = False
@@ -566,7 +566,7 @@ Public Class clsAutomationNTFSTemplatePlan
                                             drValidate1 = dtblNTFSTemplatePackMain.Select("Code <> '" & sCode1 & "' AND Description = '" & sDescription1 & "'")
 
                                             If drValidate1.Length > 0 Then
-                                                Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intCtr + 1, 14, "NTFS Template Pack", _
+                                                Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intCtr + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "NTFS Template Pack", _
                                                                         sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSTemplatePackExcel = False
                                                 bflag = False
@@ -582,7 +582,7 @@ Public Class clsAutomationNTFSTemplatePlan
                                     ' for the detail row.
                                     If Not (pclsAutomationNTFSSubGroupExportExcl.gf_ValidatedNTFSTemplate(Trim(.Rows(intCtr)("Notes_Main_Code")), _
                                     Trim(.Rows(intCtr)("Notes_Main_Description")), sFin_Notes_Code)) Then
-                                        Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intCtr + 1, 19, "NTFS Template", _
+                                        Call pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intCtr + 1, enumCOAValidation.RECORD_NOT_FOUND, "NTFS Template", _
                                         sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSTemplatePackExcel = False
                                         bflag = False

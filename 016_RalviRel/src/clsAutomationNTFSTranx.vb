@@ -451,7 +451,7 @@ Public Class clsAutomationNTFSTranx
                             blnValidate = True
 
                             If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SubTranxCode")).Length = 0 Then
-                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowNo + 1, 0, "NTFS Transaction Sub Code", "", "")
+                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowNo + 1, enumCOAValidation.IsMissing, "NTFS Transaction Sub Code", "", "")
                                 pf_ImportNTFSTranxExcelValidation = False
                                 blnValidate = False
                             End If
@@ -464,7 +464,7 @@ Public Class clsAutomationNTFSTranx
                                 ' Codes are limited to 8 characters, which is shorter than the
                                 ' NVarChar(20) @Code parameter used on insert.
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SubTranxCode")).Length > 8 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowNo + 1, 2, "eight (8)", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowNo + 1, enumCOAValidation.MaxNoFigures, "eight (8)", "", "")
                                     pf_ImportNTFSTranxExcelValidation = False
                                     blnValidate = False
                                 End If
@@ -482,14 +482,14 @@ Public Class clsAutomationNTFSTranx
                             End If
 
                             If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SubTranx")).Length = 0 Then
-                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowNo + 1, 0, "NTFS Transaction Sub", "", "")
+                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowNo + 1, enumCOAValidation.IsMissing, "NTFS Transaction Sub", "", "")
                                 pf_ImportNTFSTranxExcelValidation = False
                                 blnValidate = False
                             End If
 
                             If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SubTranx")) <> "" Then
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SubTranx")).Length > 200 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowNo + 1, 2, "two hundred (200)", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowNo + 1, enumCOAValidation.MaxNoFigures, "two hundred (200)", "", "")
                                     pf_ImportNTFSTranxExcelValidation = False
                                     blnValidate = False
                                 End If
@@ -500,14 +500,14 @@ Public Class clsAutomationNTFSTranx
                                     ' leading space and code 26 for a trailing one.
                                     strValue = .Rows(intRowNo).Item("SubTranx").ToString.Substring(0, 1)
                                     If strValue = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowNo + 1, 4, "NTFS Transaction Sub", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowNo + 1, enumCOAValidation.DectectSpacePrefix, "NTFS Transaction Sub", "", "")
                                         pf_ImportNTFSTranxExcelValidation = False
                                         blnValidate = False
                                     End If
 
                                     strValue = .Rows(intRowNo).Item("SubTranx").ToString.Substring(.Rows(intRowNo).Item("SubTranx").ToString.Length - 1, 1)
                                     If strValue = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowNo + 1, 26, "NTFS Transaction Sub", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowNo + 1, enumCOAValidation.DectectSpacePostfix, "NTFS Transaction Sub", "", "")
                                         pf_ImportNTFSTranxExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -517,7 +517,7 @@ Public Class clsAutomationNTFSTranx
                             If blnValidate Then
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SubAlternateText")) <> "" Then
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SubAlternateText")).Length > 200 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowNo + 1, 2, "two hundred (200)", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowNo + 1, enumCOAValidation.MaxNoFigures, "two hundred (200)", "", "")
                                         pf_ImportNTFSTranxExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -525,14 +525,14 @@ Public Class clsAutomationNTFSTranx
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SubAlternateText")).Length > 0 Then
                                         strSubAlternateText = .Rows(intRowNo).Item("SubAlternateText").ToString.Substring(0, 1)
                                         If strSubAlternateText = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowNo + 1, 4, "NTFS Sub Transaction Alternate Text", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowNo + 1, enumCOAValidation.DectectSpacePrefix, "NTFS Sub Transaction Alternate Text", "", "")
                                             pf_ImportNTFSTranxExcelValidation = False
                                             blnValidate = False
                                         End If
 
                                         strSubAlternateText = .Rows(intRowNo).Item("SubAlternateText").ToString.Substring(.Rows(intRowNo).Item("SubAlternateText").ToString.Length - 1, 1)
                                         If strSubAlternateText = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowNo + 1, 26, "NTFS Sub Transaction Alternate Text", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowNo + 1, enumCOAValidation.DectectSpacePostfix, "NTFS Sub Transaction Alternate Text", "", "")
                                             pf_ImportNTFSTranxExcelValidation = False
                                             blnValidate = False
                                         End If
@@ -545,7 +545,7 @@ Public Class clsAutomationNTFSTranx
                                     ' The only values accepted are blank, "y" and "Y". The second
                                     ' pass then turns any non-blank value into "Yes".
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SubHideRptRow")).ToLower <> "y" Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", intRowNo + 1, 18, "", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", intRowNo + 1, enumCOAValidation.OnlyYAllowed, "", "", "")
                                         pf_ImportNTFSTranxExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -555,7 +555,7 @@ Public Class clsAutomationNTFSTranx
                             If blnValidate Then
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SubHideRptRowDesc")) <> "" Then
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SubHideRptRowDesc")).ToLower <> "y" Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowNo + 1, 18, "", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowNo + 1, enumCOAValidation.OnlyYAllowed, "", "", "")
                                         pf_ImportNTFSTranxExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -564,14 +564,14 @@ Public Class clsAutomationNTFSTranx
 
                             If blnValidate Then
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainTranxCode")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowNo + 1, 0, "NTFS Transaction Main Code", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowNo + 1, enumCOAValidation.IsMissing, "NTFS Transaction Main Code", "", "")
                                     pf_ImportNTFSTranxExcelValidation = False
                                     blnValidate = False
                                 End If
 
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainTranxCode")) <> "" Then
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainTranxCode")).Length > 8 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowNo + 1, 2, "eight (8)", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowNo + 1, enumCOAValidation.MaxNoFigures, "eight (8)", "", "")
                                         pf_ImportNTFSTranxExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -587,14 +587,14 @@ Public Class clsAutomationNTFSTranx
                                 End If
 
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainTranx")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, 0, "NTFS Transaction Main", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, enumCOAValidation.IsMissing, "NTFS Transaction Main", "", "")
                                     pf_ImportNTFSTranxExcelValidation = False
                                     blnValidate = False
                                 End If
 
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainTranx")) <> "" Then
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainTranx")).Length > 200 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, 2, "two hundred (200)", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, enumCOAValidation.MaxNoFigures, "two hundred (200)", "", "")
                                         pf_ImportNTFSTranxExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -602,14 +602,14 @@ Public Class clsAutomationNTFSTranx
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainTranx")).Length > 0 Then
                                         strMainLeftSpace = .Rows(intRowNo).Item("MainTranx").ToString.Substring(0, 1)
                                         If strMainLeftSpace = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, 4, "NTFS Transaction Main", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, enumCOAValidation.DectectSpacePrefix, "NTFS Transaction Main", "", "")
                                             pf_ImportNTFSTranxExcelValidation = False
                                             blnValidate = False
                                         End If
 
                                         strMainLeftSpace = .Rows(intRowNo).Item("MainTranx").ToString.Substring(.Rows(intRowNo).Item("MainTranx").ToString.Length - 1, 1)
                                         If strMainLeftSpace = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, 26, "NTFS Transaction Main", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, enumCOAValidation.DectectSpacePostfix, "NTFS Transaction Main", "", "")
                                             pf_ImportNTFSTranxExcelValidation = False
                                             blnValidate = False
                                         End If
@@ -620,7 +620,7 @@ Public Class clsAutomationNTFSTranx
                             If blnValidate Then
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainAlternateText")) <> "" Then
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainAlternateText")).Length > 200 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", intRowNo + 1, 2, "two hundred (200)", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", intRowNo + 1, enumCOAValidation.MaxNoFigures, "two hundred (200)", "", "")
                                         pf_ImportNTFSTranxExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -628,14 +628,14 @@ Public Class clsAutomationNTFSTranx
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainAlternateText")).Length > 0 Then
                                         strMainAlternateText = .Rows(intRowNo).Item("MainAlternateText").ToString.Substring(0, 1)
                                         If strMainAlternateText = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", intRowNo + 1, 4, "NTFS Main Transaction Alternate Text", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", intRowNo + 1, enumCOAValidation.DectectSpacePrefix, "NTFS Main Transaction Alternate Text", "", "")
                                             pf_ImportNTFSTranxExcelValidation = False
                                             blnValidate = False
                                         End If
 
                                         strMainAlternateText = .Rows(intRowNo).Item("MainAlternateText").ToString.Substring(.Rows(intRowNo).Item("MainAlternateText").ToString.Length - 1, 1)
                                         If strMainAlternateText = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", intRowNo + 1, 26, "NTFS Main Transaction Alternate Text", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", intRowNo + 1, enumCOAValidation.DectectSpacePostfix, "NTFS Main Transaction Alternate Text", "", "")
                                             pf_ImportNTFSTranxExcelValidation = False
                                             blnValidate = False
                                         End If
@@ -646,7 +646,7 @@ Public Class clsAutomationNTFSTranx
                             If blnValidate Then
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainHideRptRow")) <> "" Then
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainHideRptRow")).ToLower <> "y" Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "I", intRowNo + 1, 18, "", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "I", intRowNo + 1, enumCOAValidation.OnlyYAllowed, "", "", "")
                                         pf_ImportNTFSTranxExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -656,7 +656,7 @@ Public Class clsAutomationNTFSTranx
                             If blnValidate Then
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainHideRptRowDesc")) <> "" Then
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("MainHideRptRowDesc")).ToLower <> "y" Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "J", intRowNo + 1, 18, "", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "J", intRowNo + 1, enumCOAValidation.OnlyYAllowed, "", "", "")
                                         pf_ImportNTFSTranxExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -665,14 +665,14 @@ Public Class clsAutomationNTFSTranx
 
                             If blnValidate Then
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SectionCode")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "K", intRowNo + 1, 0, "NTFS Section Code", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "K", intRowNo + 1, enumCOAValidation.IsMissing, "NTFS Section Code", "", "")
                                     pf_ImportNTFSTranxExcelValidation = False
                                     blnValidate = False
                                 End If
 
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SectionCode")) <> "" Then
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("SectionCode")).Length > 8 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "K", intRowNo + 1, 2, "eight (8)", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "K", intRowNo + 1, enumCOAValidation.MaxNoFigures, "eight (8)", "", "")
                                         pf_ImportNTFSTranxExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -688,7 +688,7 @@ Public Class clsAutomationNTFSTranx
                                 End If
 
                                 If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Section")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, 0, "NTFS Section", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, enumCOAValidation.IsMissing, "NTFS Section", "", "")
                                     pf_ImportNTFSTranxExcelValidation = False
                                     blnValidate = False
                                 End If
@@ -699,7 +699,7 @@ Public Class clsAutomationNTFSTranx
                                     ' sub descriptions allow 200, matching their NVarChar(200)
                                     ' parameters.
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Section")).Length > 100 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, 2, "hundred (100)", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", "", "")
                                         pf_ImportNTFSTranxExcelValidation = False
                                         blnValidate = False
                                     End If
@@ -707,14 +707,14 @@ Public Class clsAutomationNTFSTranx
                                     If clsExtended.IsDBStrNull(.Rows(intRowNo).Item("Section")).Length > 0 Then
                                         strSectionLeftSpace = .Rows(intRowNo).Item("Section").ToString.Substring(0, 1)
                                         If strSectionLeftSpace = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, 4, "NTFS Section", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, enumCOAValidation.DectectSpacePrefix, "NTFS Section", "", "")
                                             pf_ImportNTFSTranxExcelValidation = False
                                             blnValidate = False
                                         End If
 
                                         strSectionLeftSpace = .Rows(intRowNo).Item("Section").ToString.Substring(.Rows(intRowNo).Item("Section").ToString.Length - 1, 1)
                                         If strSectionLeftSpace = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, 26, "NTFS Section", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, enumCOAValidation.DectectSpacePostfix, "NTFS Section", "", "")
                                             pf_ImportNTFSTranxExcelValidation = False
                                             blnValidate = False
                                         End If
@@ -800,7 +800,7 @@ Public Class clsAutomationNTFSTranx
                                     ' The code is already stored under another description, which
                                     ' gives error 7 on column A.
                                     If gf_ValidatedNTFSTranxSubDuplicated(Trim(.Rows(intRowNo).Item("SubTranxCode")), Trim(.Rows(intRowNo).Item("SubTranx"))) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowNo + 1, 7, "NTFS transaction sub", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowNo + 1, enumCOAValidation.UPDATEPROCESS, "NTFS transaction sub", "", "")
                                         gf_ValidatedImportNTFSTranxExcel = False
                                         blnValidate = False
                                     End If
@@ -811,7 +811,7 @@ Public Class clsAutomationNTFSTranx
                                         ' The description is already stored under another code,
                                         ' which gives error 13 on column B.
                                         If gf_ValidatedNTFSTranxSubDescDuplicated(Trim(.Rows(intRowNo).Item("SubTranxCode")), Trim(.Rows(intRowNo).Item("SubTranx"))) Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowNo + 1, 13, "NTFS transaction sub", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowNo + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "NTFS transaction sub", "", "")
                                             gf_ValidatedImportNTFSTranxExcel = False
                                             blnValidate = False
                                         End If
@@ -838,7 +838,7 @@ Public Class clsAutomationNTFSTranx
                                             ' worksheet.
                                             drNTFSTranxSub = dtblNTFSTranxSub.Select("Code = '" & strSubCode & "' AND Description <> '" & strSubDesc & "'")
                                             If drNTFSTranxSub.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowNo + 1, 11, "NTFS transaction sub", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowNo + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "NTFS transaction sub", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSTranxExcel = False
                                                 blnValidate = False
                                             End If
@@ -859,7 +859,7 @@ Public Class clsAutomationNTFSTranx
                                             ' under a different code.
                                             drNTFSTranxSub = dtblNTFSTranxSub.Select("Code <> '" & strCodeReplace & "' AND Description = '" & strDescReplace & "'")
                                             If drNTFSTranxSub.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowNo + 1, 14, "NTFS transaction sub", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowNo + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "NTFS transaction sub", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSTranxExcel = False
                                                 blnValidate = False
                                             End If
@@ -903,7 +903,7 @@ Public Class clsAutomationNTFSTranx
                                 If blnValidate Then
                                     If strFin_Notes_MainTranx_Code = "" Then
                                         If gf_ValidatedNTFSTranxMainDuplicated(Trim(.Rows(intRowNo).Item("MainTranxCode")), Trim(.Rows(intRowNo).Item("MainTranx"))) Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowNo + 1, 7, "NTFS transaction main", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowNo + 1, enumCOAValidation.UPDATEPROCESS, "NTFS transaction main", "", "")
                                             gf_ValidatedImportNTFSTranxExcel = False
                                             blnValidate = False
                                         End If
@@ -913,7 +913,7 @@ Public Class clsAutomationNTFSTranx
                                 If blnValidate Then
                                     If strFin_Notes_MainTranx_Code = "" Then
                                         If gf_ValidatedNTFSTranxMainDescDuplicated(Trim(.Rows(intRowNo).Item("MainTranxCode")), Trim(.Rows(intRowNo).Item("MainTranx"))) Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, 13, "NTFS transaction main", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "NTFS transaction main", "", "")
                                             gf_ValidatedImportNTFSTranxExcel = False
                                             blnValidate = False
                                         End If
@@ -931,7 +931,7 @@ Public Class clsAutomationNTFSTranx
 
                                             drNTFSTranxMain = dtblNTFSTranxMain.Select("Code = '" & strMainCode & "' AND Description <> '" & strMainDesc & "'")
                                             If drNTFSTranxMain.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowNo + 1, 11, "NTFS transaction main", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowNo + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "NTFS transaction main", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSTranxExcel = False
                                                 blnValidate = False
                                             End If
@@ -950,7 +950,7 @@ Public Class clsAutomationNTFSTranx
 
                                             drNTFSTranxMain = dtblNTFSTranxMain.Select("Code <> '" & strMainCodeReplace & "' AND Description = '" & strMainDescReplace & "'")
                                             If drNTFSTranxMain.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, 14, "NTFS transaction main", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "NTFS transaction main", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSTranxExcel = False
                                                 blnValidate = False
                                             End If
@@ -963,7 +963,7 @@ Public Class clsAutomationNTFSTranx
                                     ' existing sub item cannot be attached to a new main item
                                     ' through import, so the row is rejected.
                                     If strFin_Notes_SubTranx_Code <> "" And strFin_Notes_MainTranx_Code = "" Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowNo + 1, 16, "SubTranxNoMatchMainTranx", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowNo + 1, enumCOAValidation.ResourceErrorMessage, "SubTranxNoMatchMainTranx", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSTranxExcel = False
                                         blnValidate = False
                                     End If
@@ -975,7 +975,7 @@ Public Class clsAutomationNTFSTranx
                                         ' M_Notes_SubTranx. The import only accepts the stored
                                         ' pairing.
                                         If gf_ValidatedNTFSSubMainTranxData(strFin_Notes_SubTranx_Code, strFin_Notes_MainTranx_Code) = False Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, 16, "SubTranxNoMatchMainTranx", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", intRowNo + 1, enumCOAValidation.ResourceErrorMessage, "SubTranxNoMatchMainTranx", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSTranxExcel = False
                                             blnValidate = False
                                         End If
@@ -1011,7 +1011,7 @@ Public Class clsAutomationNTFSTranx
                                 If blnValidate Then
                                     If strFin_Notes_Section_Code = "" Then
                                         If gf_ValidatedNTFSSectionDuplicated(Trim(.Rows(intRowNo).Item("SectionCode")), Trim(.Rows(intRowNo).Item("Section"))) Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "K", intRowNo + 1, 7, "NTFS section", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "K", intRowNo + 1, enumCOAValidation.UPDATEPROCESS, "NTFS section", "", "")
                                             gf_ValidatedImportNTFSTranxExcel = False
                                             blnValidate = False
                                         End If
@@ -1021,7 +1021,7 @@ Public Class clsAutomationNTFSTranx
                                 If blnValidate Then
                                     If strFin_Notes_Section_Code = "" Then
                                         If gf_ValidatedNTFSSectionDescDuplicated(Trim(.Rows(intRowNo).Item("SectionCode")), Trim(.Rows(intRowNo).Item("Section"))) Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, 13, "NTFS section", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "NTFS section", "", "")
                                             gf_ValidatedImportNTFSTranxExcel = False
                                             blnValidate = False
                                         End If
@@ -1039,7 +1039,7 @@ Public Class clsAutomationNTFSTranx
 
                                             drNTFSSection = dtblNTFSSection.Select("SectionCode = '" & strSectionCode & "' AND Section <> '" & strSectionDesc & "'")
                                             If drNTFSSection.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "K", intRowNo + 1, 11, "NTFS section", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "K", intRowNo + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "NTFS section", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSTranxExcel = False
                                                 blnValidate = False
                                             End If
@@ -1058,7 +1058,7 @@ Public Class clsAutomationNTFSTranx
 
                                             drNTFSSection = dtblNTFSSection.Select("SectionCode <> '" & strSectionCodeReplace & "' AND Section = '" & strSectionDescReplace & "'")
                                             If drNTFSSection.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, 14, "NTFS section", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "NTFS section", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSTranxExcel = False
                                                 blnValidate = False
                                             End If
@@ -1071,7 +1071,7 @@ Public Class clsAutomationNTFSTranx
                                     ' is rejected in the same way as a sub item whose main item is
                                     ' new.
                                     If strFin_Notes_MainTranx_Code <> "" And strFin_Notes_Section_Code = "" Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "K", intRowNo + 1, 16, "MainTranxNoMatchSection", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "K", intRowNo + 1, enumCOAValidation.ResourceErrorMessage, "MainTranxNoMatchSection", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSTranxExcel = False
                                         blnValidate = False
                                     End If
@@ -1082,7 +1082,7 @@ Public Class clsAutomationNTFSTranx
                                     ' this section.
                                     If strFin_Notes_MainTranx_Code <> "" And strFin_Notes_Section_Code <> "" Then
                                         If gf_ValidatedNTFSMainTranxSectionData(strFin_Notes_MainTranx_Code, strFin_Notes_Section_Code) = False Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, 16, "MainTranxNoMatchSection", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", intRowNo + 1, enumCOAValidation.ResourceErrorMessage, "MainTranxNoMatchSection", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSTranxExcel = False
                                             blnValidate = False
                                         End If

@@ -458,14 +458,14 @@ Public Class clsAutomationNTFSVarPost
 
                             'Column A
                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("NTAVarianceCode")).Length = 0 Then
-                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iCnt + 1, 0, "NTFS Variance Posting Setup Code", sOriWorksheetName, "")
+                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iCnt + 1, enumCOAValidation.IsMissing, "NTFS Variance Posting Setup Code", sOriWorksheetName, "")
                                 pf_ImportNTFSVarPostingExcelValidation = False
                                 bNoError = False
                             End If
 
                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("NTAVarianceCode")) <> "" Then
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("NTAVarianceCode")).Length > 8 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iCnt + 1, 2, "eight (8)", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iCnt + 1, enumCOAValidation.MaxNoFigures, "eight (8)", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
@@ -482,14 +482,14 @@ Public Class clsAutomationNTFSVarPost
 
                             'Column B
                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("NTAVarianceDesc")).Length = 0 Then
-                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iCnt + 1, 0, "NTFS Variance Posting Setup Description", sOriWorksheetName, "")
+                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iCnt + 1, enumCOAValidation.IsMissing, "NTFS Variance Posting Setup Description", sOriWorksheetName, "")
                                 pf_ImportNTFSVarPostingExcelValidation = False
                                 bNoError = False
                             End If
 
                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("NTAVarianceDesc")) <> "" Then
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("NTAVarianceDesc")).Length > 100 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iCnt + 1, 2, "hundred (100)", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iCnt + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
@@ -500,7 +500,7 @@ Public Class clsAutomationNTFSVarPost
                             If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("NTAVarianceDesc")).Length > 0 Then
                                 Dim sSpace As String = .Rows(iCnt).Item("NTAVarianceDesc").ToString.Substring(0, 1)
                                 If sSpace = " " Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iCnt + 1, 4, "NTFS Variance Posting Setup Description", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iCnt + 1, enumCOAValidation.DectectSpacePrefix, "NTFS Variance Posting Setup Description", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
@@ -509,7 +509,7 @@ Public Class clsAutomationNTFSVarPost
                                 ' "Cash " fails here, while "Cash" and "Ca sh" pass.
                                 sSpace = .Rows(iCnt).Item("NTAVarianceDesc").ToString.Substring(.Rows(iCnt).Item("NTAVarianceDesc").ToString.Length - 1, 1)
                                 If sSpace = " " Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iCnt + 1, 26, "NTFS Variance Posting Setup Description", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iCnt + 1, enumCOAValidation.DectectSpacePostfix, "NTFS Variance Posting Setup Description", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
@@ -518,13 +518,13 @@ Public Class clsAutomationNTFSVarPost
                             'Column C, D, E
                             If bNoError Then
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("Notes_Main_Code")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iCnt + 1, 0, "NTFS Template Code", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iCnt + 1, enumCOAValidation.IsMissing, "NTFS Template Code", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
 
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("Notes_Main_Description")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iCnt + 1, 0, "NTFS Template Description", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iCnt + 1, enumCOAValidation.IsMissing, "NTFS Template Description", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
@@ -535,7 +535,7 @@ Public Class clsAutomationNTFSVarPost
                                 ' Anything else is rejected.
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("FormulaCellWithZero")) <> "" Then
                                     If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("FormulaCellWithZero")).ToLower <> "y" Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", iCnt + 1, 18, "", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", iCnt + 1, enumCOAValidation.OnlyYAllowed, "", sOriWorksheetName, "")
                                         pf_ImportNTFSVarPostingExcelValidation = False
                                         bNoError = False
                                     End If
@@ -545,13 +545,13 @@ Public Class clsAutomationNTFSVarPost
                             If bNoError Then
                                 'Column F, G
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("SourceSubCatCode")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", iCnt + 1, 0, "NTFS Sub Category Code (Source)", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", iCnt + 1, enumCOAValidation.IsMissing, "NTFS Sub Category Code (Source)", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
 
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("SourceSubCat")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", iCnt + 1, 0, "NTFS Sub Category Description (Source)", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", iCnt + 1, enumCOAValidation.IsMissing, "NTFS Sub Category Description (Source)", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
@@ -560,13 +560,13 @@ Public Class clsAutomationNTFSVarPost
                             If bNoError Then
                                 'Column H, I
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("SourceSubTranxCode")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", iCnt + 1, 0, "NTFS Sub Transaction Code (Source)", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", iCnt + 1, enumCOAValidation.IsMissing, "NTFS Sub Transaction Code (Source)", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
 
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("SourceSubTranx")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "I", iCnt + 1, 0, "NTFS Sub Transaction Description (Source)", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "I", iCnt + 1, enumCOAValidation.IsMissing, "NTFS Sub Transaction Description (Source)", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
@@ -575,13 +575,13 @@ Public Class clsAutomationNTFSVarPost
                             If bNoError Then
                                 'Column J, K
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("TargetSubCatCode")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "J", iCnt + 1, 0, "NTFS Sub Category Code (Target)", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "J", iCnt + 1, enumCOAValidation.IsMissing, "NTFS Sub Category Code (Target)", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
 
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("TargetSubCat")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "K", iCnt + 1, 0, "NTFS Sub Category Description (Target)", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "K", iCnt + 1, enumCOAValidation.IsMissing, "NTFS Sub Category Description (Target)", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
@@ -590,13 +590,13 @@ Public Class clsAutomationNTFSVarPost
                             If bNoError Then
                                 'Column L, M
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("TargetSubTranxCode")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", iCnt + 1, 0, "NTFS Sub Transaction Code (Target)", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", iCnt + 1, enumCOAValidation.IsMissing, "NTFS Sub Transaction Code (Target)", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
 
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("TargetSubTranx")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "M", iCnt + 1, 0, "NTFS Sub Transaction Description (Target)", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "M", iCnt + 1, enumCOAValidation.IsMissing, "NTFS Sub Transaction Description (Target)", sOriWorksheetName, "")
                                     pf_ImportNTFSVarPostingExcelValidation = False
                                     bNoError = False
                                 End If
@@ -608,7 +608,7 @@ Public Class clsAutomationNTFSVarPost
                                 ' pass trims it.
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("Nature")) <> "" Then
                                     If .Rows(iCnt).Item("Nature") <> "+" And .Rows(iCnt).Item("Nature") <> "-" Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "N", iCnt + 1, 23, "", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "N", iCnt + 1, enumCOAValidation.OnlyPositiveSign, "", sOriWorksheetName, "")
                                         pf_ImportNTFSVarPostingExcelValidation = False
                                         bNoError = False
                                     End If
@@ -622,12 +622,12 @@ Public Class clsAutomationNTFSVarPost
                                 ' rejected.
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("RangeFrom")) <> "" Then
                                     If Not IsNumeric(.Rows(iCnt).Item("RangeFrom")) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "O", iCnt + 1, 3, "", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "O", iCnt + 1, enumCOAValidation.NotNumeric, "", sOriWorksheetName, "")
                                         pf_ImportNTFSVarPostingExcelValidation = False
                                     Else
                                         Dim aryTemp() As String = Trim(FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("RangeFrom"))).Split(".")
                                         If aryTemp.Length > 1 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "O", iCnt + 1, 25, "", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "O", iCnt + 1, enumCOAValidation.NODECIMALALLOWED, "", sOriWorksheetName, "")
                                             pf_ImportNTFSVarPostingExcelValidation = False
                                         End If
                                     End If
@@ -637,12 +637,12 @@ Public Class clsAutomationNTFSVarPost
                             If bNoError Then
                                 If FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("RangeTo")) <> "" Then
                                     If Not IsNumeric(.Rows(iCnt).Item("RangeTo")) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "P", iCnt + 1, 3, "", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "P", iCnt + 1, enumCOAValidation.NotNumeric, "", sOriWorksheetName, "")
                                         pf_ImportNTFSVarPostingExcelValidation = False
                                     Else
                                         Dim aryTemp() As String = Trim(FMergeBusiness.clsExtended.IsDBStrNull(.Rows(iCnt).Item("RangeTo"))).Split(".")
                                         If aryTemp.Length > 1 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "P", iCnt + 1, 25, "", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "P", iCnt + 1, enumCOAValidation.NODECIMALALLOWED, "", sOriWorksheetName, "")
                                             pf_ImportNTFSVarPostingExcelValidation = False
                                         End If
                                     End If
@@ -716,7 +716,7 @@ Public Class clsAutomationNTFSVarPost
                                 ' reused with another description.
                                 If sFinNotesMVarianceCode = "" Then
                                     If gf_ValidatedNTFSVarPostingDuplicated(Trim(.Rows(iCnt).Item("NTAVarianceCode")), Trim(.Rows(iCnt).Item("NTAVarianceDesc"))) = True Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iCnt + 1, 7, "NTFS Variance Posting Setup", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iCnt + 1, enumCOAValidation.UPDATEPROCESS, "NTFS Variance Posting Setup", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSVarPostingExcel = False
                                         bNoError = False
                                     End If
@@ -727,7 +727,7 @@ Public Class clsAutomationNTFSVarPost
                                     ' code.
                                     If sFinNotesMVarianceCode = "" Then
                                         If gf_ValidatedNTFSVarPostingDescDuplicated(Trim(.Rows(iCnt).Item("NTAVarianceCode")), Trim(.Rows(iCnt).Item("NTAVarianceDesc"))) = True Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iCnt + 1, 13, "NTFS Variance Posting Setup", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iCnt + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "NTFS Variance Posting Setup", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSVarPostingExcel = False
                                             bNoError = False
                                         End If
@@ -745,7 +745,7 @@ Public Class clsAutomationNTFSVarPost
                                             strNTAVarianceDesc = Trim(.Rows(iCnt).Item("NTAVarianceDesc")) : strNTAVarianceDesc = strNTAVarianceDesc.Replace("'", "''")
                                             drExistingFoundMain = dtblNTFSVarPostMain.Select("NTAVarianceCode = '" & strNTAVarianceCode & "' AND NTAVarianceDesc <> '" & strNTAVarianceDesc & "'")
                                             If drExistingFoundMain.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iCnt + 1, 11, "NTFS Variance Posting Setup", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iCnt + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "NTFS Variance Posting Setup", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSVarPostingExcel = False
                                                 bNoError = False
                                             End If
@@ -760,7 +760,7 @@ Public Class clsAutomationNTFSVarPost
                                             strNTAVarianceDesc = Trim(.Rows(iCnt).Item("NTAVarianceDesc")) : strNTAVarianceDesc = strNTAVarianceDesc.Replace("'", "''")
                                             drExistingFoundMain = dtblNTFSVarPostMain.Select("NTAVarianceCode <> '" & strNTAVarianceCode & "' AND NTAVarianceDesc = '" & strNTAVarianceDesc & "'")
                                             If drExistingFoundMain.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iCnt + 1, 14, "NTFS Variance Posting Setup", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iCnt + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "NTFS Variance Posting Setup", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSVarPostingExcel = False
                                                 bNoError = False
                                             End If
@@ -770,7 +770,7 @@ Public Class clsAutomationNTFSVarPost
 
                                 If bNoError = True Then
                                     If Not pclsAutomationNTFSSubGroupExportExcl.gf_ValidatedNTFSTemplate(Trim(.Rows(iCnt).Item("Notes_Main_Code")), Trim(.Rows(iCnt).Item("Notes_Main_Description")), sFinNotesCode) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iCnt + 1, 19, "NTFS Template", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iCnt + 1, enumCOAValidation.RECORD_NOT_FOUND, "NTFS Template", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSVarPostingExcel = False
                                         bNoError = False
                                     End If
@@ -781,7 +781,7 @@ Public Class clsAutomationNTFSVarPost
                                     ' updating, the setup's own key is excluded so that it
                                     ' does not block itself.
                                     If Not gf_ValidateNTFSVarPostingNotes(sFinNotesCode, sFinNotesMVarianceCode) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iCnt + 1, 16, "InvalidNTFSTemplateUsed", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iCnt + 1, enumCOAValidation.ResourceErrorMessage, "InvalidNTFSTemplateUsed", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSVarPostingExcel = False
                                         bNoError = False
                                     End If
@@ -796,7 +796,7 @@ Public Class clsAutomationNTFSVarPost
                                         strNTAVarianceDesc = Trim(.Rows(iCnt).Item("NTAVarianceDesc")) : strNTAVarianceDesc = strNTAVarianceDesc.Replace("'", "''")
                                         drExistingFoundMain = dtblNTFSVarPostMain.Select("Fin_Notes_Code = '" & sFinNotesCode & "' AND NTAVarianceCode <> '" & strNTAVarianceCode & "' AND NTAVarianceDesc <> '" & strNTAVarianceDesc & "'")
                                         If drExistingFoundMain.Length > 0 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iCnt + 1, 16, "InvalidNTFSTemplateUsed", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iCnt + 1, enumCOAValidation.ResourceErrorMessage, "InvalidNTFSTemplateUsed", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSVarPostingExcel = False
                                             bNoError = False
                                         End If
@@ -816,7 +816,7 @@ Public Class clsAutomationNTFSVarPost
 
                                 If bNoError = True Then
                                     If Not pclsAutomationNTFSSubGroupExportExcl.gf_ValidatedNTFSSubCat(Trim(.Rows(iCnt).Item("SourceSubCatCode")), Trim(.Rows(iCnt).Item("SourceSubCat")), sFinSrcSubCatCode) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", iCnt + 1, 19, "NTFS Sub Category", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", iCnt + 1, enumCOAValidation.RECORD_NOT_FOUND, "NTFS Sub Category", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSVarPostingExcel = False
                                         bNoError = False
                                     End If
@@ -832,7 +832,7 @@ Public Class clsAutomationNTFSVarPost
 
                                 If bNoError = True Then
                                     If Not pclsAutomationNTFSSubGroupExportExcl.gf_ValidatedNTFSSubTranx(Trim(.Rows(iCnt).Item("SourceSubTranxCode")), Trim(.Rows(iCnt).Item("SourceSubTranx")), sFinSrcSubTranxCode) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", iCnt + 1, 19, "NTFS Sub Transaction", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", iCnt + 1, enumCOAValidation.RECORD_NOT_FOUND, "NTFS Sub Transaction", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSVarPostingExcel = False
                                         bNoError = False
                                     End If
@@ -867,7 +867,7 @@ Public Class clsAutomationNTFSVarPost
 
                                 If bNoError = True Then
                                     If Not pclsAutomationNTFSSubGroupExportExcl.gf_ValidatedNTFSSubCat(Trim(.Rows(iCnt).Item("TargetSubCatCode")), Trim(.Rows(iCnt).Item("TargetSubCat")), sFinTgtSubCatCode) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "J", iCnt + 1, 19, "NTFS Sub Category", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "J", iCnt + 1, enumCOAValidation.RECORD_NOT_FOUND, "NTFS Sub Category", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSVarPostingExcel = False
                                         bNoError = False
                                     End If
@@ -883,7 +883,7 @@ Public Class clsAutomationNTFSVarPost
 
                                 If bNoError = True Then
                                     If Not pclsAutomationNTFSSubGroupExportExcl.gf_ValidatedNTFSSubTranx(Trim(.Rows(iCnt).Item("TargetSubTranxCode")), Trim(.Rows(iCnt).Item("TargetSubTranx")), sFinTgtSubTranxCode) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", iCnt + 1, 19, "NTFS Sub Transaction", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "L", iCnt + 1, enumCOAValidation.RECORD_NOT_FOUND, "NTFS Sub Transaction", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSVarPostingExcel = False
                                         bNoError = False
                                     End If
@@ -941,9 +941,9 @@ Public Class clsAutomationNTFSVarPost
                                     If dtblNTFSVarPostDetail.Rows.Count > 0 Then
                                         drExistingFound = dtblNTFSVarPostDetail.Select("Fin_Notes_Code = '" & sFinNotesCode & "' AND Fin_SourceNotes_SubCategory_Code = '" & sFinSrcSubCatCode & "' AND Fin_SourceNotes_SubTranx_Code = '" & sFinSrcSubTranxCode & "'")
                                         If drExistingFound.Length > 0 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iCnt + 1, 16, "OneSourceOneTarget", sOriWorksheetName, "")
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", iCnt + 1, 16, "OneSourceOneTarget", sOriWorksheetName, "")
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", iCnt + 1, 16, "OneSourceOneTarget", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iCnt + 1, enumCOAValidation.ResourceErrorMessage, "OneSourceOneTarget", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", iCnt + 1, enumCOAValidation.ResourceErrorMessage, "OneSourceOneTarget", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", iCnt + 1, enumCOAValidation.ResourceErrorMessage, "OneSourceOneTarget", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSVarPostingExcel = False
                                             bNoError = False
                                         End If

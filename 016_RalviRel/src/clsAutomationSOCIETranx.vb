@@ -398,7 +398,7 @@ Public Class clsAutomationSOCIETranx
 
                             'Insert row into error log data grid if there is no Code being insert
                             If IsDBStrNull(.Rows(iColCount).Item("Code")).Length = 0 Then
-                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iColCount + 1, 0, "SOCIE Transaction Sub Code")
+                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iColCount + 1, enumCOAValidation.IsMissing, "SOCIE Transaction Sub Code")
                                 pf_ImportSOCIETranxExcelValidation = False
                                 bResult = False
                             End If
@@ -406,7 +406,7 @@ Public Class clsAutomationSOCIETranx
                             'Data value type validation
                             If IsDBStrNull(.Rows(iColCount).Item("Code")) <> "" Then
                                 If IsDBStrNull(.Rows(iColCount).Item("Code")).Length > 8 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iColCount + 1, 2, "eight (8)")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iColCount + 1, enumCOAValidation.MaxNoFigures, "eight (8)")
                                     pf_ImportSOCIETranxExcelValidation = False
                                     bResult = False
                                 End If
@@ -417,7 +417,7 @@ Public Class clsAutomationSOCIETranx
                                     ' not a space, so each code gets at most one space error.
                                     sLeftStr = .Rows(iColCount).Item("Code").ToString.Substring(0, 1)
                                     If sLeftStr = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iColCount + 1, 4, "SOCIE Transaction Sub Code")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iColCount + 1, enumCOAValidation.DectectSpacePrefix, "SOCIE Transaction Sub Code")
                                         pf_ImportSOCIETranxExcelValidation = False
                                         bResult = False
                                     Else
@@ -432,7 +432,7 @@ Public Class clsAutomationSOCIETranx
                             End If
 
                             If IsDBStrNull(.Rows(iColCount).Item("Description")).Length = 0 Then
-                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iColCount + 1, 0, "SOCIE Transaction Sub")
+                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iColCount + 1, enumCOAValidation.IsMissing, "SOCIE Transaction Sub")
                                 pf_ImportSOCIETranxExcelValidation = False
                                 bResult = False
                             End If
@@ -440,7 +440,7 @@ Public Class clsAutomationSOCIETranx
                             'Data value type validation
                             If IsDBStrNull(.Rows(iColCount).Item("Description")) <> "" Then
                                 If IsDBStrNull(.Rows(iColCount).Item("Description")).Length > 100 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iColCount + 1, 2, "hundred (100)")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iColCount + 1, enumCOAValidation.MaxNoFigures, "hundred (100)")
                                     pf_ImportSOCIETranxExcelValidation = False
                                     bResult = False
                                 End If
@@ -448,7 +448,7 @@ Public Class clsAutomationSOCIETranx
                                 If IsDBStrNull(.Rows(iColCount).Item("Description")).Length > 0 Then
                                     sLeftStr = .Rows(iColCount).Item("Description").ToString.Substring(0, 1)
                                     If sLeftStr = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iColCount + 1, 4, "SOCIE Transaction Sub")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iColCount + 1, enumCOAValidation.DectectSpacePrefix, "SOCIE Transaction Sub")
                                         pf_ImportSOCIETranxExcelValidation = False
                                         bResult = False
                                     End If
@@ -458,7 +458,7 @@ Public Class clsAutomationSOCIETranx
                                     ' same cell.
                                     sRightStr = .Rows(iColCount).Item("Description").ToString.Substring(.Rows(iColCount).Item("Description").ToString.Length - 1, 1)
                                     If sRightStr = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iColCount + 1, 26, "SOCIE Transaction Sub")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iColCount + 1, enumCOAValidation.DectectSpacePostfix, "SOCIE Transaction Sub")
                                         pf_ImportSOCIETranxExcelValidation = False
                                         bResult = False
                                     End If
@@ -471,7 +471,7 @@ Public Class clsAutomationSOCIETranx
                             ' from its first failing group only.
                             If bResult = True Then
                                 If IsDBStrNull(.Rows(iColCount).Item("TranxMainCode")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iColCount + 1, 0, "SOCIE Transaction Main Code")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iColCount + 1, enumCOAValidation.IsMissing, "SOCIE Transaction Main Code")
                                     pf_ImportSOCIETranxExcelValidation = False
                                     bResult = False
                                 End If
@@ -479,7 +479,7 @@ Public Class clsAutomationSOCIETranx
                                 'Data value type validation
                                 If IsDBStrNull(.Rows(iColCount).Item("TranxMainCode")) <> "" Then
                                     If IsDBStrNull(.Rows(iColCount).Item("TranxMainCode")).Length > 8 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iColCount + 1, 2, "eight (8)")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iColCount + 1, enumCOAValidation.MaxNoFigures, "eight (8)")
                                         pf_ImportSOCIETranxExcelValidation = False
                                         bResult = False
                                     End If
@@ -487,7 +487,7 @@ Public Class clsAutomationSOCIETranx
                                     If IsDBStrNull(.Rows(iColCount).Item("TranxMainCode")).Length > 0 Then
                                         sLeftStr = .Rows(iColCount).Item("TranxMainCode").ToString.Substring(0, 1)
                                         If sLeftStr = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iColCount + 1, 4, "SOCIE Transaction Main Code")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iColCount + 1, enumCOAValidation.DectectSpacePrefix, "SOCIE Transaction Main Code")
                                             pf_ImportSOCIETranxExcelValidation = False
                                             bResult = False
                                         Else
@@ -502,7 +502,7 @@ Public Class clsAutomationSOCIETranx
                                 End If
 
                                 If IsDBStrNull(.Rows(iColCount).Item("TranxMain")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iColCount + 1, 0, "SOCIE Transaction Main")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iColCount + 1, enumCOAValidation.IsMissing, "SOCIE Transaction Main")
                                     pf_ImportSOCIETranxExcelValidation = False
                                     bResult = False
                                 End If
@@ -510,7 +510,7 @@ Public Class clsAutomationSOCIETranx
                                 'Data value type validation
                                 If IsDBStrNull(.Rows(iColCount).Item("TranxMain")) <> "" Then
                                     If IsDBStrNull(.Rows(iColCount).Item("TranxMain")).Length > 100 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iColCount + 1, 2, "hundred (100)")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iColCount + 1, enumCOAValidation.MaxNoFigures, "hundred (100)")
                                         pf_ImportSOCIETranxExcelValidation = False
                                         bResult = False
                                     End If
@@ -518,14 +518,14 @@ Public Class clsAutomationSOCIETranx
                                     If IsDBStrNull(.Rows(iColCount).Item("TranxMain")).Length > 0 Then
                                         sLeftStr = .Rows(iColCount).Item("TranxMain").ToString.Substring(0, 1)
                                         If sLeftStr = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iColCount + 1, 4, "SOCIE Transaction Main")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iColCount + 1, enumCOAValidation.DectectSpacePrefix, "SOCIE Transaction Main")
                                             pf_ImportSOCIETranxExcelValidation = False
                                             bResult = False
                                         End If
 
                                         sRightStr = .Rows(iColCount).Item("TranxMain").ToString.Substring(.Rows(iColCount).Item("TranxMain").ToString.Length - 1, 1)
                                         If sRightStr = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iColCount + 1, 26, "SOCIE Transaction Main")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iColCount + 1, enumCOAValidation.DectectSpacePostfix, "SOCIE Transaction Main")
                                             pf_ImportSOCIETranxExcelValidation = False
                                             bResult = False
                                         End If
@@ -537,7 +537,7 @@ Public Class clsAutomationSOCIETranx
                                 ' A missing type is logged but bResult stays True, so column F
                                 ' is still checked for the same row.
                                 If IsDBStrNull(.Rows(iColCount).Item("TranxType")) = "" Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", iColCount + 1, 0, "SOCIE Transaction Type")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", iColCount + 1, enumCOAValidation.IsMissing, "SOCIE Transaction Type")
                                     pf_ImportSOCIETranxExcelValidation = False
                                 End If
                             End If
@@ -547,7 +547,7 @@ Public Class clsAutomationSOCIETranx
                                     ' Column F may be blank or "y" in any case. Any other
                                     ' value is an error.
                                     If IsDBStrNull(.Rows(iColCount).Item("RptBlankRow")).ToLower <> "y" Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", iColCount + 1, 18, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", iColCount + 1, enumCOAValidation.OnlyYAllowed, "")
                                         pf_ImportSOCIETranxExcelValidation = False
                                         bResult = False
                                     End If
@@ -609,7 +609,7 @@ Public Class clsAutomationSOCIETranx
                                 If gf_ValidatedSOCIETranxSub(Trim(.Rows(iColCount).Item("Code")), _
                                                              Trim(.Rows(iColCount).Item("Description")), _
                                                              sFin_SOCIE_Tranx_Sub_Code) = True Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iColCount + 1, 8, "SOCIE transaction sub")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iColCount + 1, enumCOAValidation.INSERTPROCESSFAIL, "SOCIE transaction sub")
                                     gf_ValidatedImportSOCIETranxExcel = False
                                     bFlag = False
                                 End If
@@ -617,7 +617,7 @@ Public Class clsAutomationSOCIETranx
                                 'Validation of duplicated Fin SOCIE Tranx Sub Code
                                 If sFin_SOCIE_Tranx_Sub_Code = "" Then
                                     If gf_ValidatedSOCIETranxSubDuplicated(Trim(.Rows(iColCount).Item("Code")), Trim(.Rows(iColCount).Item("Description"))) = True Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iColCount + 1, 7, "SOCIE transaction sub")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iColCount + 1, enumCOAValidation.UPDATEPROCESS, "SOCIE transaction sub")
                                         gf_ValidatedImportSOCIETranxExcel = False
                                         bFlag = False
                                     End If
@@ -627,7 +627,7 @@ Public Class clsAutomationSOCIETranx
                                 If bFlag = True Then
                                     If sFin_SOCIE_Tranx_Sub_Code = "" Then
                                         If gf_ValidatedSOCIETranxSubDescDuplicated(Trim(.Rows(iColCount).Item("Code")), Trim(.Rows(iColCount).Item("Description"))) = True Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iColCount + 1, 13, "SOCIE transaction sub")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iColCount + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "SOCIE transaction sub")
                                             gf_ValidatedImportSOCIETranxExcel = False
                                             bFlag = False
                                         End If
@@ -651,7 +651,7 @@ Public Class clsAutomationSOCIETranx
                                             ' the error entry.
                                             drCheckDtblTranxSub = dtblSOCIETranxSub.Select("Code = '" & sCodeChk & "' AND Description <> '" & sDescChk & "'")
                                             If drCheckDtblTranxSub.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iColCount + 1, 11, "SOCIE transaction sub", sOriWorksheetName)
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", iColCount + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "SOCIE transaction sub", sOriWorksheetName)
                                                 gf_ValidatedImportSOCIETranxExcel = False
                                                 bFlag = False
                                             End If
@@ -670,7 +670,7 @@ Public Class clsAutomationSOCIETranx
 
                                             drCheckDtblTranxSub = dtblSOCIETranxSub.Select("Code <> '" & sCodeChk & "' AND Description = '" & sDescChk & "'")
                                             If drCheckDtblTranxSub.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iColCount + 1, 14, "SOCIE transaction sub", sOriWorksheetName)
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", iColCount + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "SOCIE transaction sub", sOriWorksheetName)
                                                 gf_ValidatedImportSOCIETranxExcel = False
                                                 bFlag = False
                                             End If
@@ -696,7 +696,7 @@ Public Class clsAutomationSOCIETranx
                                     'Validation of duplicated Fin_SOCIE_Tranx_Main_Code
                                     If sSOCIE_Tranx_Main_Code = "" Then
                                         If gf_ValidatedSOCIETranxMainDuplicated(Trim(.Rows(iColCount).Item("TranxMainCode")), Trim(.Rows(iColCount).Item("TranxMain"))) = True Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iColCount + 1, 7, "SOCIE transaction main")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iColCount + 1, enumCOAValidation.UPDATEPROCESS, "SOCIE transaction main")
                                             gf_ValidatedImportSOCIETranxExcel = False
                                             bFlag = False
                                         End If
@@ -706,7 +706,7 @@ Public Class clsAutomationSOCIETranx
                                 If bFlag = True Then
                                     If sSOCIE_Tranx_Main_Code = "" Then
                                         If gf_ValidatedSOCIETranxMainDescDuplicated(Trim(.Rows(iColCount).Item("TranxMainCode")), Trim(.Rows(iColCount).Item("TranxMain"))) = True Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iColCount + 1, 13, "SOCIE transaction main")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iColCount + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "SOCIE transaction main")
                                             gf_ValidatedImportSOCIETranxExcel = False
                                             bFlag = False
                                         End If
@@ -727,7 +727,7 @@ Public Class clsAutomationSOCIETranx
                                             ' when the main is not already in the database.
                                             drCheckDtblTranxMain = dtblSOCIETranxMain.Select("Code = '" & sTranxMainCodeChk & "' AND Description <> '" & sTranxMainChk & "'")
                                             If drCheckDtblTranxMain.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iColCount + 1, 11, "SOCIE transaction main", sOriWorksheetName)
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", iColCount + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "SOCIE transaction main", sOriWorksheetName)
                                                 gf_ValidatedImportSOCIETranxExcel = False
                                                 bFlag = False
                                             End If
@@ -746,7 +746,7 @@ Public Class clsAutomationSOCIETranx
 
                                             drCheckDtblTranxMain = dtblSOCIETranxMain.Select("Code <> '" & sTranxMainCodeChk & "' AND Description = '" & sTranxMainChk & "'")
                                             If drCheckDtblTranxMain.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iColCount + 1, 14, "SOCIE transaction main", sOriWorksheetName)
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", iColCount + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "SOCIE transaction main", sOriWorksheetName)
                                                 gf_ValidatedImportSOCIETranxExcel = False
                                                 bFlag = False
                                             End If

@@ -399,7 +399,7 @@ Public Class clsAutomationXBRLCat
                             '*** Column A: XBRL Worksheet Code
                             'Blank
                             If IsDBStrNull(.Rows(i).Item("XBRLMainCode")).Length = 0 Then
-                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", (i + 1), 0, "XBRL Worksheet Code", "", "")
+                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", (i + 1), enumCOAValidation.IsMissing, "XBRL Worksheet Code", "", "")
                                 pf_ImportXBRLCatExcelValidation = False
                                 blnPassValidation = False
                             End If
@@ -407,7 +407,7 @@ Public Class clsAutomationXBRLCat
                             If Not IsDBStrNull(.Rows(i).Item("XBRLMainCode")) = "" Then
                                 'Max 8 char
                                 If IsDBStrNull(.Rows(i).Item("XBRLMainCode")).Length > 8 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", (i + 1), 2, "eight (8)", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", (i + 1), enumCOAValidation.MaxNoFigures, "eight (8)", "", "")
                                     pf_ImportXBRLCatExcelValidation = False
                                     blnPassValidation = False
                                 End If
@@ -416,7 +416,7 @@ Public Class clsAutomationXBRLCat
                                 If IsDBStrNull(.Rows(i).Item("XBRLMainCode")).Length > 0 Then
                                     strStartChar = .Rows(i).Item("XBRLMainCode").ToString.Substring(0, 1)
                                     If strStartChar = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", (i + 1), 4, "XBRL Worksheet Code", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", (i + 1), enumCOAValidation.DectectSpacePrefix, "XBRL Worksheet Code", "", "")
                                         pf_ImportXBRLCatExcelValidation = False
                                         blnPassValidation = False
                                     Else
@@ -435,7 +435,7 @@ Public Class clsAutomationXBRLCat
                             '*** Column B: XBRL Worksheet Description
                             'Blank
                             If IsDBStrNull(.Rows(i).Item("XBRLMainDesc")).Length = 0 Then
-                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", (i + 1), 0, "XBRL Worksheet Description", "", "")
+                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", (i + 1), enumCOAValidation.IsMissing, "XBRL Worksheet Description", "", "")
                                 pf_ImportXBRLCatExcelValidation = False
                                 blnPassValidation = False
                             End If
@@ -443,7 +443,7 @@ Public Class clsAutomationXBRLCat
                             If Not IsDBStrNull(.Rows(i).Item("XBRLMainDesc")) = "" Then
                                 'Max 100 char
                                 If IsDBStrNull(.Rows(i).Item("XBRLMainDesc")).Length > 100 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", (i + 1), 2, "hundred (100)", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", (i + 1), enumCOAValidation.MaxNoFigures, "hundred (100)", "", "")
                                     pf_ImportXBRLCatExcelValidation = False
                                     blnPassValidation = False
                                 End If
@@ -453,14 +453,14 @@ Public Class clsAutomationXBRLCat
                             If IsDBStrNull(.Rows(i).Item("XBRLMainDesc")).Length > 0 Then
                                 strEndChar = .Rows(i).Item("XBRLMainDesc").ToString.Substring(0, 1)
                                 If strEndChar = " " Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", (i + 1), 4, "XBRL Worksheet Description", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", (i + 1), enumCOAValidation.DectectSpacePrefix, "XBRL Worksheet Description", "", "")
                                     pf_ImportXBRLCatExcelValidation = False
                                     blnPassValidation = False
                                 End If
 
                                 strEndChar = .Rows(i).Item("XBRLMainDesc").ToString.Substring(.Rows(i).Item("XBRLMainDesc").ToString.Length - 1, 1)
                                 If strEndChar = " " Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", (i + 1), 26, "XBRL Worksheet Description", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", (i + 1), enumCOAValidation.DectectSpacePostfix, "XBRL Worksheet Description", "", "")
                                     pf_ImportXBRLCatExcelValidation = False
                                     blnPassValidation = False
                                 End If
@@ -470,7 +470,7 @@ Public Class clsAutomationXBRLCat
                             If blnPassValidation Then
                                 'Blank
                                 If IsDBStrNull(.Rows(i).Item("ObreRixSource")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", (i + 1), 0, "FinIntegarte Source", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", (i + 1), enumCOAValidation.IsMissing, "FinIntegarte Source", "", "")
                                     pf_ImportXBRLCatExcelValidation = False
                                     blnPassValidation = False
                                 End If
@@ -480,7 +480,7 @@ Public Class clsAutomationXBRLCat
                             If blnPassValidation Then
                                 'Blank
                                 If IsDBStrNull(.Rows(i).Item("XBRLCatCode")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", (i + 1), 0, "XBRL Category Code", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", (i + 1), enumCOAValidation.IsMissing, "XBRL Category Code", "", "")
                                     pf_ImportXBRLCatExcelValidation = False
                                     blnPassValidation = False
                                 End If
@@ -488,7 +488,7 @@ Public Class clsAutomationXBRLCat
                                 If Not IsDBStrNull(.Rows(i).Item("XBRLCatCode")) = "" Then
                                     'Max 8 char
                                     If IsDBStrNull(.Rows(i).Item("XBRLCatCode")).Length > 8 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", (i + 1), 2, "eight (8)", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", (i + 1), enumCOAValidation.MaxNoFigures, "eight (8)", "", "")
                                         pf_ImportXBRLCatExcelValidation = False
                                         blnPassValidation = False
                                     End If
@@ -497,7 +497,7 @@ Public Class clsAutomationXBRLCat
                                     If IsDBStrNull(.Rows(i).Item("XBRLCatCode")).Length > 0 Then
                                         strStartChar = .Rows(i).Item("XBRLCatCode").ToString.Substring(0, 1)
                                         If strStartChar = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", (i + 1), 4, "XBRL Category Code", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", (i + 1), enumCOAValidation.DectectSpacePrefix, "XBRL Category Code", "", "")
                                             pf_ImportXBRLCatExcelValidation = False
                                             blnPassValidation = False
                                         Else
@@ -516,7 +516,7 @@ Public Class clsAutomationXBRLCat
                                 '*** Column E: XBRL Category Description
                                 'Blank
                                 If IsDBStrNull(.Rows(i).Item("XBRLCatDesc")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (i + 1), 0, "XBRL Category Description", "", "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (i + 1), enumCOAValidation.IsMissing, "XBRL Category Description", "", "")
                                     pf_ImportXBRLCatExcelValidation = False
                                     blnPassValidation = False
                                 End If
@@ -524,7 +524,7 @@ Public Class clsAutomationXBRLCat
                                 If Not IsDBStrNull(.Rows(i).Item("XBRLCatDesc")) = "" Then
                                     'Max 100 characters
                                     If IsDBStrNull(.Rows(i).Item("XBRLCatDesc")).Length > 100 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (i + 1), 2, "hundred (100)", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (i + 1), enumCOAValidation.MaxNoFigures, "hundred (100)", "", "")
                                         pf_ImportXBRLCatExcelValidation = False
                                         blnPassValidation = False
                                     End If
@@ -534,14 +534,14 @@ Public Class clsAutomationXBRLCat
                                 If IsDBStrNull(.Rows(i).Item("XBRLCatDesc")).Length > 0 Then
                                     strEndChar = .Rows(i).Item("XBRLCatDesc").ToString.Substring(0, 1)
                                     If strEndChar = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (i + 1), 4, "XBRL Category Description", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (i + 1), enumCOAValidation.DectectSpacePrefix, "XBRL Category Description", "", "")
                                         pf_ImportXBRLCatExcelValidation = False
                                         blnPassValidation = False
                                     End If
 
                                     strEndChar = .Rows(i).Item("XBRLCatDesc").ToString.Substring(.Rows(i).Item("XBRLCatDesc").ToString.Length - 1, 1)
                                     If strEndChar = " " Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (i + 1), 26, "XBRL Category Description", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (i + 1), enumCOAValidation.DectectSpacePostfix, "XBRL Category Description", "", "")
                                         pf_ImportXBRLCatExcelValidation = False
                                         blnPassValidation = False
                                     End If
@@ -553,7 +553,7 @@ Public Class clsAutomationXBRLCat
                                 'Invalid char (not y)
                                 If Not IsDBStrNull(.Rows(i).Item("IsTotal")) = "" Then
                                     If Not IsDBStrNull(.Rows(i).Item("IsTotal")).ToLower = "y" Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", (i + 1), 18, "", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", (i + 1), enumCOAValidation.OnlyYAllowed, "", "", "")
                                         pf_ImportXBRLCatExcelValidation = False
                                     End If
                                 End If
@@ -564,7 +564,7 @@ Public Class clsAutomationXBRLCat
                                 If IsDBStrNull(.Rows(i).Item("IsTotal")) = "" Then
                                     'Blank
                                     If IsDBStrNull(.Rows(i).Item("ElementLabel")).Length = 0 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", (i + 1), 0, "XBRL Column Description", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", (i + 1), enumCOAValidation.IsMissing, "XBRL Column Description", "", "")
                                         pf_ImportXBRLCatExcelValidation = False
                                         blnPassValidation = False
                                     End If
@@ -572,7 +572,7 @@ Public Class clsAutomationXBRLCat
                                     If Not IsDBStrNull(.Rows(i).Item("ElementLabel")) = "" Then
                                         'Max 255 characters
                                         If IsDBStrNull(.Rows(i).Item("ElementLabel")).Length > 255 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", (i + 1), 2, "255", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", (i + 1), enumCOAValidation.MaxNoFigures, "255", "", "")
                                             pf_ImportXBRLCatExcelValidation = False
                                             blnPassValidation = False
                                         End If
@@ -582,14 +582,14 @@ Public Class clsAutomationXBRLCat
                                     If IsDBStrNull(.Rows(i).Item("ElementLabel")).Length > 0 Then
                                         strEndChar = .Rows(i).Item("ElementLabel").ToString.Substring(0, 1)
                                         If strEndChar = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", (i + 1), 4, "XBRL Column Description", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", (i + 1), enumCOAValidation.DectectSpacePrefix, "XBRL Column Description", "", "")
                                             pf_ImportXBRLCatExcelValidation = False
                                             blnPassValidation = False
                                         End If
 
                                         strEndChar = .Rows(i).Item("ElementLabel").ToString.Substring(.Rows(i).Item("ElementLabel").ToString.Length - 1, 1)
                                         If strEndChar = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", (i + 1), 26, "XBRL Column Description", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "G", (i + 1), enumCOAValidation.DectectSpacePostfix, "XBRL Column Description", "", "")
                                             pf_ImportXBRLCatExcelValidation = False
                                             blnPassValidation = False
                                         End If
@@ -598,7 +598,7 @@ Public Class clsAutomationXBRLCat
                                     '*** Column H: XBRL Column ID
                                     'Blank
                                     If IsDBStrNull(.Rows(i).Item("ElementID")).Length = 0 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", (i + 1), 0, "XBRL Column ID", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", (i + 1), enumCOAValidation.IsMissing, "XBRL Column ID", "", "")
                                         pf_ImportXBRLCatExcelValidation = False
                                         blnPassValidation = False
                                     End If
@@ -606,7 +606,7 @@ Public Class clsAutomationXBRLCat
                                     If Not IsDBStrNull(.Rows(i).Item("ElementID")) = "" Then
                                         'Max 255 characters
                                         If IsDBStrNull(.Rows(i).Item("ElementID")).Length > 255 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", (i + 1), 2, "255", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", (i + 1), enumCOAValidation.MaxNoFigures, "255", "", "")
                                             pf_ImportXBRLCatExcelValidation = False
                                             blnPassValidation = False
                                         End If
@@ -616,14 +616,14 @@ Public Class clsAutomationXBRLCat
                                     If IsDBStrNull(.Rows(i).Item("ElementID")).Length > 0 Then
                                         strEndChar = .Rows(i).Item("ElementID").ToString.Substring(0, 1)
                                         If strEndChar = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", (i + 1), 4, "XBRL Column ID", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", (i + 1), enumCOAValidation.DectectSpacePrefix, "XBRL Column ID", "", "")
                                             pf_ImportXBRLCatExcelValidation = False
                                             blnPassValidation = False
                                         End If
 
                                         strEndChar = .Rows(i).Item("ElementID").ToString.Substring(.Rows(i).Item("ElementID").ToString.Length - 1, 1)
                                         If strEndChar = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", (i + 1), 26, "XBRL Column ID", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", (i + 1), enumCOAValidation.DectectSpacePostfix, "XBRL Column ID", "", "")
                                             pf_ImportXBRLCatExcelValidation = False
                                             blnPassValidation = False
                                         End If
@@ -686,7 +686,7 @@ Public Class clsAutomationXBRLCat
                                 If sFin_XBRL_MainCat_Code = "" Then
                                     'Not Exist in DB > Validate Duplicate in Excel
                                     If gf_ValidatedXBRLWorksheetDuplicated(Trim(.Rows(i).Item("XBRLMainCode")), Trim(.Rows(i).Item("XBRLMainDesc")), sFin_XBRL_Set_Code) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", (i + 1), 7, "XBRL worksheet", "", "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", (i + 1), enumCOAValidation.UPDATEPROCESS, "XBRL worksheet", "", "")
                                         gf_ValidatedImportXBRLCatExcel = False
                                         blnPassValidation = False
                                     End If
@@ -696,7 +696,7 @@ Public Class clsAutomationXBRLCat
                                     'Not Exist in DB
                                     If sFin_XBRL_MainCat_Code = "" Then
                                         If gf_ValidatedXBRLWorksheetDescDuplicated(Trim(.Rows(i).Item("XBRLMainCode")), Trim(.Rows(i).Item("XBRLMainDesc")), sFin_XBRL_Set_Code) Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", (i + 1), 13, "XBRL worksheet", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", (i + 1), enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "XBRL worksheet", "", "")
                                             gf_ValidatedImportXBRLCatExcel = False
                                             blnPassValidation = False
                                         End If
@@ -715,7 +715,7 @@ Public Class clsAutomationXBRLCat
 
                                             dr = dtblXBRLWorksheet.Select("Code = '" & sCode & "' AND Description <> '" & sDesc & "'")
                                             If dr.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", (i + 1), 11, "XBRL worksheet", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", (i + 1), enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "XBRL worksheet", sOriWorksheetName, "")
                                                 gf_ValidatedImportXBRLCatExcel = False
                                                 blnPassValidation = False
                                             End If
@@ -735,7 +735,7 @@ Public Class clsAutomationXBRLCat
 
                                             dr = dtblXBRLWorksheet.Select("Code <> '" & sCode2 & "' AND Description = '" & sDesc2 & "'")
                                             If dr.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", (i + 1), 14, "XBRL worksheet", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", (i + 1), enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "XBRL worksheet", sOriWorksheetName, "")
                                                 gf_ValidatedImportXBRLCatExcel = False
                                                 blnPassValidation = False
                                             End If
@@ -790,7 +790,7 @@ Public Class clsAutomationXBRLCat
 
                                             drWsDetail = dtblXBRLWorksheetDetail.Select("XBRLMainCode = '" & sCode & "' AND ObreRixSource <> '" & sObreRixSource & "'")
                                             If drWsDetail.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", (i + 1), 21, "ObreRix source", sOriWorksheetName, "XBRL worksheet")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", (i + 1), enumCOAValidation.DESCRIPTION_IS_DIFFERENT, "ObreRix source", sOriWorksheetName, "XBRL worksheet")
                                                 gf_ValidatedImportXBRLCatExcel = False
                                                 blnPassValidation = False
                                             End If
@@ -804,7 +804,7 @@ Public Class clsAutomationXBRLCat
                                 'in Excel - dtblXBRLCategory
                                 If blnPassValidation Then
                                     If Not gf_ValidatedXBRLCat(Trim(.Rows(i).Item("XBRLCatCode")), Trim(.Rows(i).Item("XBRLCatDesc")), sFin_XBRL_Set_Code, sFin_XBRL_SubCat_Code) Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", (i + 1), 8, "XBRL Category", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", (i + 1), enumCOAValidation.INSERTPROCESSFAIL, "XBRL Category", sOriWorksheetName, "")
                                         gf_ValidatedImportXBRLCatExcel = False
                                         blnPassValidation = False
                                     End If
@@ -814,7 +814,7 @@ Public Class clsAutomationXBRLCat
                                     If sFin_XBRL_SubCat_Code = "" Then
                                         'Not Exist in DB > Validate Duplicate code
                                         If gf_ValidatedXBRLCatDuplicated(Trim(.Rows(i).Item("XBRLCatCode")), Trim(.Rows(i).Item("XBRLCatDesc")), sFin_XBRL_Set_Code) Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", (i + 1), 7, "XBRL category", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", (i + 1), enumCOAValidation.UPDATEPROCESS, "XBRL category", "", "")
                                             gf_ValidatedImportXBRLCatExcel = False
                                             blnPassValidation = False
                                         End If
@@ -825,7 +825,7 @@ Public Class clsAutomationXBRLCat
                                     If sFin_XBRL_SubCat_Code = "" Then
                                         'Not Exist in DB > Validate Duplicate description
                                         If gf_ValidatedXBRLCatDescDuplicated(Trim(.Rows(i).Item("XBRLCatCode")), Trim(.Rows(i).Item("XBRLCatDesc")), sFin_XBRL_Set_Code) Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (i + 1), 13, "XBRL category", "", "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (i + 1), enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "XBRL category", "", "")
                                             gf_ValidatedImportXBRLCatExcel = False
                                             blnPassValidation = False
                                         End If
@@ -844,7 +844,7 @@ Public Class clsAutomationXBRLCat
 
                                             drXBRLCategory = dtblXBRLCategory.Select("Code = '" & sCode & "' AND Description <> '" & sDesc & "'")
                                             If drXBRLCategory.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", (i + 1), 11, "XBRL category", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", (i + 1), enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "XBRL category", sOriWorksheetName, "")
                                                 gf_ValidatedImportXBRLCatExcel = False
                                                 blnPassValidation = False
                                             End If
@@ -864,7 +864,7 @@ Public Class clsAutomationXBRLCat
 
                                             drXBRLCategory = dtblXBRLCategory.Select("Code <> '" & sCode2 & "' AND Description = '" & sDesc2 & "'")
                                             If drXBRLCategory.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (i + 1), 14, "XBRL category", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", (i + 1), enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "XBRL category", sOriWorksheetName, "")
                                                 gf_ValidatedImportXBRLCatExcel = False
                                                 blnPassValidation = False
                                             End If
@@ -887,7 +887,7 @@ Public Class clsAutomationXBRLCat
                                         'Check Duplicate - Not allow duplicate from action file
                                         If Not IsDBStrNull(.Rows(i).Item("IsTotal")) = "" Then
                                             If Not gf_ValidateXBRLCatIsTotal(sFin_XBRL_MainCat_Code) Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", (i + 1), 16, "XBRLOneIsTotalColumnOnly", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", (i + 1), enumCOAValidation.ResourceErrorMessage, "XBRLOneIsTotalColumnOnly", sOriWorksheetName, "")
                                                 gf_ValidatedImportXBRLCatExcel = False
                                                 blnPassValidation = False
                                             End If
@@ -905,7 +905,7 @@ Public Class clsAutomationXBRLCat
 
                                             drXBRLCategory = dtblXBRLCategory.Select("XBRLMainCode = '" & sCode & "' AND IsTotal = 'Yes'")
                                             If drXBRLCategory.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", (i + 1), 16, "XBRLOneIsTotalColumnOnly", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", (i + 1), enumCOAValidation.ResourceErrorMessage, "XBRLOneIsTotalColumnOnly", sOriWorksheetName, "")
                                                 gf_ValidatedImportXBRLCatExcel = False
                                                 blnPassValidation = False
                                             End If
@@ -934,7 +934,7 @@ Public Class clsAutomationXBRLCat
                                         'Check ElementId is exist in DB
                                         If Not gf_ValidatedXBRLCatElementId(sElementId, sFin_XBRL_Set_Code) Then
                                             'Exist in DB
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", (i + 1), 22, "XBRL column id", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", (i + 1), enumCOAValidation.duplicatedRecordWitnDiffCode, "XBRL column id", sOriWorksheetName, "")
                                             gf_ValidatedImportXBRLCatExcel = False
                                             blnPassValidation = False
                                         End If
@@ -948,7 +948,7 @@ Public Class clsAutomationXBRLCat
                                             sElementId1 = sElementId1.Replace("'", "''")
                                             drXBRLCategory = dtblXBRLCategory.Select("ElementID = '" & sElementId1 & "'")
                                             If drXBRLCategory.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", (i + 1), 22, "XBRL column id", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "H", (i + 1), enumCOAValidation.duplicatedRecordWitnDiffCode, "XBRL column id", sOriWorksheetName, "")
                                                 gf_ValidatedImportXBRLCatExcel = False
                                                 blnPassValidation = False
                                             End If
