@@ -283,7 +283,7 @@ Partial Public Class clsWSegmentDiscontinue
             Else
                 ' This function is public, so a caller may pass "0". The journal is then sent as
                 ' the number 0 rather than as the text code.
-                paramReverseJournal.Value = CInt(0)
+                paramReverseJournal.Value = 0
             End If
 
             If rbtnBusiness.Checked = True Then
