@@ -55,7 +55,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
 
                                         ' An empty rate goes through IsDBNumberNull before CDbl.
                                         row2.Cells(4).Value = gf_NumBoxFormatNumber(Format(CDbl(IsDBNumberNull(.Cells("Rate").Value)), FinmergeExRateDecimalFormat))
-                                        row2.Cells(5).Value = gf_NumBoxFormatNumber(Format(CDbl(numPercentage), FinmergeExRateDecimalFormat))
+                                        row2.Cells(5).Value = gf_NumBoxFormatNumber(Format(numPercentage, FinmergeExRateDecimalFormat))
                                         row2.Cells(6).Value = 0
                                         row2.Cells(7).Value = "Result"
                                     End With
@@ -99,7 +99,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                             row2.Cells(3).Value = Format(FormatNumber(.Cells("Forex_Debit").Value, True) - FormatNumber(.Cells("Forex_Credit").Value, True), FinmergeDecimalFormat)
 
                                             row2.Cells(4).Value = gf_NumBoxFormatNumber(Format(CDbl(IsDBNumberNull(.Cells("Rate").Value)), FinmergeExRateDecimalFormat))
-                                            row2.Cells(5).Value = gf_NumBoxFormatNumber(Format(CDbl(numPercentage), FinmergeExRateDecimalFormat))
+                                            row2.Cells(5).Value = gf_NumBoxFormatNumber(Format(numPercentage, FinmergeExRateDecimalFormat))
 
                                             row2.Cells(6).Value = 0
                                             row2.Cells(7).Value = "Result"
@@ -144,7 +144,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                         row2.Cells(2).Value = Format(FormatNumber(.Cells("Debit").Value, True) - FormatNumber(.Cells("Credit").Value, True), FinmergeDecimalFormat)
                                         row2.Cells(3).Value = 0
 
-                                        row2.Cells(4).Value = gf_NumBoxFormatNumber(Format(CDbl(numPercentage), FinmergeExRateDecimalFormat))
+                                        row2.Cells(4).Value = gf_NumBoxFormatNumber(Format(numPercentage, FinmergeExRateDecimalFormat))
                                         row2.Cells(5).Value = 0
                                         row2.Cells(6).Value = "Result"
                                     End With
@@ -184,7 +184,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
 
                                             row2.Cells(3).Value = Format(FormatNumber(.Cells("Debit").Value, True) - FormatNumber(.Cells("Credit").Value, True), FinmergeDecimalFormat)
 
-                                            row2.Cells(4).Value = gf_NumBoxFormatNumber(Format(CDbl(numPercentage), FinmergeExRateDecimalFormat))
+                                            row2.Cells(4).Value = gf_NumBoxFormatNumber(Format(numPercentage, FinmergeExRateDecimalFormat))
                                             row2.Cells(5).Value = 0
                                             row2.Cells(6).Value = "Result"
 

@@ -41,7 +41,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                             ' The sign is flipped so credit balances show as positive. For
                             ' example, Debit 100 and Credit 400 give 300.
                             .Cells(2).Value = Format((clsExtended.FormatNumber(CType(dgTB, DataGridView).Rows(i).Cells("Debit").Value, True) - clsExtended.FormatNumber(CType(dgTB, DataGridView).Rows(i).Cells("Credit").Value, True)) * -1, FinmergeDecimalFormat)
-                            .Cells(3).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(numPercentage, Double), FinmergeExRateDecimalFormat))
+                            .Cells(3).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(numPercentage, FinmergeExRateDecimalFormat))
                             ' The result is filled in by the final loop once all rows exist.
                             .Cells(4).Value = 0
                             .Cells(5).Value = "Result"
@@ -107,7 +107,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     ' This is a placeholder. The loop after the exchange-difference step sets the
                     ' amount.
                     drDR.Cells(2).Value = 0
-                    drDR.Cells(3).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(numPercentage, Double), FinmergeExRateDecimalFormat))
+                    drDR.Cells(3).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(numPercentage, FinmergeExRateDecimalFormat))
                     drDR.Cells(4).Value = 0
                     drDR.Cells(5).Value = "Result"
 
@@ -139,7 +139,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     .Cells(1).Tag = strRECode
 
                     .Cells(2).Value = Format(dblTotalPL, FinmergeDecimalFormat)
-                    .Cells(3).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(numPercentage, Double), FinmergeExRateDecimalFormat))
+                    .Cells(3).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(numPercentage, FinmergeExRateDecimalFormat))
                     .Cells(4).Value = 0
                     .Cells(5).Value = "Result"
 
@@ -175,7 +175,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                     .Cells(0).Tag = gExDiff
                     .Cells(1).Tag = gExDiff
                     .Cells(2).Value = 0
-                    .Cells(3).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(numPercentage, Double), FinmergeExRateDecimalFormat))
+                    .Cells(3).Value = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(numPercentage, FinmergeExRateDecimalFormat))
                     .Cells(4).Value = 0
                     .Cells(5).Value = "Result"
                 End With

@@ -187,7 +187,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                         ' Percentage is the single share holding from
                                         ' cboPercentageShareHolding, not a per-line value. It uses
                                         ' the exchange rate decimal format.
-                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(dblPercentage, Double), FinmergeExRateDecimalFormat))
+                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(dblPercentage, FinmergeExRateDecimalFormat))
                                         ' Amount is taken as already computed in the grid. Nothing
                                         ' here recalculates it from TB_Amount, Rate and
                                         ' Percentage.
@@ -238,7 +238,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                         newRow.Item("AccCode") = .Cells("AccCode").Value
                                         newRow.Item("FinCOACode") = .Cells("FinCOACode").Value
                                         newRow.Item("TB_Amount") = Format(CType(IsDBNumberNull(.Cells("TB_Amount").Value), Double), FinmergeDecimalFormat)
-                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(dblPercentage, Double), FinmergeExRateDecimalFormat))
+                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(dblPercentage, FinmergeExRateDecimalFormat))
 
                                         newRow.Item("Amount") = IsDBNumberNull(.Cells("Amount").Value)
                                         dtPiecemealGW.Rows.Add(newRow)
@@ -351,7 +351,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                         newRow.Item("FinCOACode") = .Cells("FinCOACode").Value
                                         newRow.Item("DispTB_Amount") = Format(CType(IsDBNumberNull(.Cells("DispTB_Amount").Value), Double), FinmergeDecimalFormat)
                                         newRow.Item("AcqTB_Amount") = Format(CType(IsDBNumberNull(.Cells("AcqTB_Amount").Value), Double), FinmergeDecimalFormat)
-                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(dblPercentage, Double), FinmergeExRateDecimalFormat))
+                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(dblPercentage, FinmergeExRateDecimalFormat))
 
                                         newRow.Item("Amount") = IsDBNumberNull(.Cells("Amount").Value)
                                         ' GroupType "A" is set on both the line rows and the
@@ -396,7 +396,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                         newRow.Item("TB_Amount") = Format(CType(IsDBNumberNull(.Cells("TB_Amount").Value), Double), FinmergeDecimalFormat)
                                         newRow.Item("CRate") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(IsDBNumberNull(.Cells("CRate").Value), Double), FinmergeExRateDecimalFormat))
                                         newRow.Item("PRate") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(IsDBNumberNull(.Cells("PRate").Value), Double), FinmergeExRateDecimalFormat))
-                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(dblPercentage, Double), FinmergeExRateDecimalFormat))
+                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(dblPercentage, FinmergeExRateDecimalFormat))
                                         newRow.Item("Amount") = IsDBNumberNull(.Cells("Amount").Value)
                                         dtGW4.Rows.Add(newRow)
                                     End If
@@ -423,7 +423,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                         ' columns.
                                         newRow.Item("PRate") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(IsDBNumberNull(.Cells("ARate").Value), Double), FinmergeExRateDecimalFormat))
 
-                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(dblPercentage, Double), FinmergeExRateDecimalFormat))
+                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(dblPercentage, FinmergeExRateDecimalFormat))
                                         newRow.Item("Amount") = IsDBNumberNull(.Cells("Amount").Value)
                                         dtGW4.Rows.Add(newRow)
                                     End If
@@ -459,7 +459,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                         newRow.Item("AccCode") = .Cells("AccCode").Value
                                         newRow.Item("FinCOACode") = .Cells("FinCOACode").Value
                                         newRow.Item("DispTB_Amount") = Format(CType(IsDBNumberNull(.Cells("DispTB_Amount").Value), Double), FinmergeDecimalFormat)
-                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(dblPercentage, Double), FinmergeExRateDecimalFormat))
+                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(dblPercentage, FinmergeExRateDecimalFormat))
 
                                         newRow.Item("Amount") = IsDBNumberNull(.Cells("Amount").Value)
                                         dtGW5.Rows.Add(newRow)
@@ -514,7 +514,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                         newRow.Item("PieceAvrageRate") = 0
                                         newRow.Item("CurClosingRate") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(IsDBNumberNull(.Cells("CRate").Value), Double), FinmergeExRateDecimalFormat))
                                         newRow.Item("CurAverageRate") = 0
-                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(dblPercentage, Double), FinmergeExRateDecimalFormat))
+                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(dblPercentage, FinmergeExRateDecimalFormat))
                                         newRow.Item("Amount") = IsDBNumberNull(.Cells("Amount").Value)
                                         dtGW8.Rows.Add(newRow)
                                     End If
@@ -543,7 +543,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                         newRow.Item("CurClosingRate") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(IsDBNumberNull(.Cells("CurRate").Value), Double), FinmergeExRateDecimalFormat))
                                         newRow.Item("CurAverageRate") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(IsDBNumberNull(.Cells("CurARate").Value), Double), FinmergeExRateDecimalFormat))
 
-                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(dblPercentage, Double), FinmergeExRateDecimalFormat))
+                                        newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(dblPercentage, FinmergeExRateDecimalFormat))
                                         newRow.Item("Amount") = IsDBNumberNull(.Cells("Amount").Value)
                                         dtGW8.Rows.Add(newRow)
                                     End If
@@ -665,7 +665,7 @@ Partial Public Class clsTrxGoodwillScheduleMain
                                             ' zero.
                                             newRow.Item("AcqTB_Amount") = Format(CType(IsDBNumberNull(.Cells("AcqTB_Amount").Value), Double), FinmergeDecimalFormat)
 
-                                            newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(CType(dblPercentage, Double), FinmergeExRateDecimalFormat))
+                                            newRow.Item("Percentage") = DrateTix.clsExtend.gf_NumBoxFormatNumber(Format(dblPercentage, FinmergeExRateDecimalFormat))
 
                                             newRow.Item("Amount") = IsDBNumberNull(.Cells("Amount").Value)
                                             newRow.Item("RowOption") = ""
