@@ -235,7 +235,7 @@ Partial Public Class clsWDisposalGainLoss
                         ' 450, posted as a debit. A zero difference posts no line.
                         Dim numGainLoss = dblCreditDebtiRows - dblAcquisitonAfter
                         If numGainLoss <> 0 Then
-                            numGainLoss = numGainLoss * CDbl(numPercentage)
+                            numGainLoss = numGainLoss * numPercentage
                             ' Each amount is rounded before it is summed, so the total matches the
                             ' rounded figures shown in the lines.
                             dblAmortisedGainLoss = dblAmortisedGainLoss + Math.Round(numGainLoss, 0)
@@ -329,7 +329,7 @@ Partial Public Class clsWDisposalGainLoss
                         dblCapital = dblCapital + dblVAR
                         ' Reserve movement since acquisition times the share sold. For example
                         ' (10,000 - 4,000) x 0.3 = 1,800, posted as a debit.
-                        dblVAR = dblVAR * CDbl(numPercentage)
+                        dblVAR = dblVAR * numPercentage
                         numTotalOtherInterestAcquistion += dblVAR
                         If dblVAR <> 0 Then
                             dgResult.Rows.Add(1)
@@ -371,7 +371,7 @@ Partial Public Class clsWDisposalGainLoss
             End With
 
             ' Positive means debit on the pre-acquisition account, negative means credit.
-            dblVarWriteOff = dblVarWriteOff * CDbl(numPercentage)
+            dblVarWriteOff = dblVarWriteOff * numPercentage
 
             Dim dtReserveOfExchange As New DataSet
 
@@ -406,7 +406,7 @@ Partial Public Class clsWDisposalGainLoss
 
             ' Realised interest follows the same sign rule: positive is a debit, negative a
             ' credit.
-            numTotalOtherInterestDisposal = numTotalOtherInterestDisposal * CDbl(numPercentage)
+            numTotalOtherInterestDisposal = numTotalOtherInterestDisposal * numPercentage
 
             If numTotalOtherInterestDisposal <> 0 Then
                 dgResult.Rows.Add(1)

@@ -59,7 +59,7 @@ Public Class clsWPiecemealMinorityInterestDisposal
                     Select Case .Rows(intCtr).Cells.Item("COA_LevelOne_Code").Value
                         Case 50 ' Balance Sheet Account
                             If gf_RetrieveRecord(.Rows(intCtr).Cells("Fin_COA_Code").Tag) = 50 Then
-                                numIS = (.Rows(intCtr).Cells.Item("Debit").Value - .Rows(intCtr).Cells.Item("Credit").Value) * CDbl(numPercentage)
+                                numIS = (.Rows(intCtr).Cells.Item("Debit").Value - .Rows(intCtr).Cells.Item("Credit").Value) * numPercentage
                                 If numIS <> 0 Then
                                     dgResult.Rows.Add(1)
                                     With dgResult.Rows.Item(dgResult.RowCount - 1)
@@ -93,7 +93,7 @@ Public Class clsWPiecemealMinorityInterestDisposal
                                     End With
                                 End If
                             Else
-                                numPL = (.Rows(intCtr).Cells.Item("Debit").Value - .Rows(intCtr).Cells.Item("Credit").Value) * CDbl(numPercentage)
+                                numPL = (.Rows(intCtr).Cells.Item("Debit").Value - .Rows(intCtr).Cells.Item("Credit").Value) * numPercentage
                                 If numPL <> 0 Then
                                     dgResult.Rows.Add(1)
                                     With dgResult.Rows.Item(dgResult.RowCount - 1)
@@ -124,9 +124,9 @@ Public Class clsWPiecemealMinorityInterestDisposal
                             End If
 
                         Case 51 'Profit Loss Current Year
-                            numRE += (.Rows(intCtr).Cells.Item("Debit").Value - .Rows(intCtr).Cells.Item("Credit").Value) * CDbl(numPercentage)
+                            numRE += (.Rows(intCtr).Cells.Item("Debit").Value - .Rows(intCtr).Cells.Item("Credit").Value) * numPercentage
                         Case 52 ' Profit Loss Pre-Acquisition
-                            numPLPre += (.Rows(intCtr).Cells.Item("Debit").Value - .Rows(intCtr).Cells.Item("Credit").Value) * CDbl(numPercentage)
+                            numPLPre += (.Rows(intCtr).Cells.Item("Debit").Value - .Rows(intCtr).Cells.Item("Credit").Value) * numPercentage
                     End Select
 
                     'New Amendment 27 Feb 2008
@@ -134,10 +134,10 @@ Public Class clsWPiecemealMinorityInterestDisposal
                         Case "PL"
                             If sFormName = "W_PiecemealMinorityInterestDisposal" Then
                                 If .Rows.Item(intCtr).Cells("COA_LevelOne_Code").Value <> 52 Then
-                                    numRE += (.Rows(intCtr).Cells.Item("Debit").Value - .Rows(intCtr).Cells.Item("Credit").Value) * CDbl(numPercentage)
+                                    numRE += (.Rows(intCtr).Cells.Item("Debit").Value - .Rows(intCtr).Cells.Item("Credit").Value) * numPercentage
                                 End If
                             Else
-                                numTempGainLoss += ((.Rows(intCtr).Cells.Item("Debit").Value - .Rows(intCtr).Cells.Item("Credit").Value) * CDbl(numPercentage))
+                                numTempGainLoss += ((.Rows(intCtr).Cells.Item("Debit").Value - .Rows(intCtr).Cells.Item("Credit").Value) * numPercentage)
                             End If
 
                     End Select
@@ -238,7 +238,7 @@ Public Class clsWPiecemealMinorityInterestDisposal
                     If System.Math.Round(.Rows.Item(intCtr).Cells("Debit").Value - .Rows.Item(intCtr).Cells("Credit").Value, 0) = 0 Then
                         Continue For
                     End If
-                    numMIPct = System.Math.Round(.Rows.Item(intCtr).Cells("Debit").Value - .Rows.Item(intCtr).Cells("Credit").Value, 0) * CDbl(numPercentage)
+                    numMIPct = System.Math.Round(.Rows.Item(intCtr).Cells("Debit").Value - .Rows.Item(intCtr).Cells("Credit").Value, 0) * numPercentage
                     If numMIPct <> 0 Then
                         dgResult.Rows.Add(1)
                         With dgResult.Rows.Item(dgResult.RowCount - 1)

@@ -616,7 +616,7 @@ Public Class clsWPiecemealOtherInvestmentDisposal
             ' A second argument of False means zero decimals, so the proceeds are shown rounded to
             ' whole units.
             txtDisposalProceed.Text = FormatNumber(numDisposalProceed.Text, False)
-            txtCostOfInvestment.Text = CDbl(dAcquisition)
+            txtCostOfInvestment.Text = dAcquisition
             txtCostOfInvestment.Text = FormatNumber(Math.Round(CDbl(txtCostOfInvestment.Text), 0), False)
 
             ' Uses the already rounded boxes. Example: proceeds 12,000 and cost 9,500.4 shown as
