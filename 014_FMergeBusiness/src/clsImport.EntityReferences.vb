@@ -69,7 +69,7 @@ Partial Public Class clsImport
 
                     ' The parent is the caller's new setup code, not the code stored in the backup
                     ' row.
-                    lParamFin_InvTranSetupCode.Value = CType(sTaxInvTranSetupReturnCode, String)
+                    lParamFin_InvTranSetupCode.Value = sTaxInvTranSetupReturnCode
                     lParamFin_Period_Code.Value = pf_Period(CStr(IsDBNumberNull(drDisp(i)("Fin_Period_Code"))))
                     lParamFin_PPECostCode.Value = pf_COA4(CStr(IsDBNumberNothing(drDisp(i)("Fin_PPECostCode"))))
                     lParamFin_AccDepnCode.Value = pf_COA4(CStr(IsDBNumberNothing(drDisp(i)("Fin_AccDepnCode"))))

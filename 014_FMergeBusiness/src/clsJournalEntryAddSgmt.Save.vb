@@ -176,8 +176,8 @@ Partial Public Class clsJournalEntryAddSgmt
 
                 ' sValue stays empty unless the journal number changed. The audit entry records it
                 ' as the change note.
-                If Not sOldJournalNo = CType(txtJournalNo, FMerge_TextBox).Text Then
-                    sValue = "Journal no has been change from """ & sOldJournalNo & """ to """ & CType(txtJournalNo, FMerge_TextBox).Text & """"
+                If Not sOldJournalNo = txtJournalNo.Text Then
+                    sValue = "Journal no has been change from """ & sOldJournalNo & """ to """ & txtJournalNo.Text & """"
                 End If
 
                 sProcName = "Finproc_Trx_Journal_MainUpdate"
@@ -205,8 +205,8 @@ dbInsert:
             prmSubGroupCode.Value = cboInvestingCo.Text("Fin_Entity_Main_Code")
             prmEntityCode.Value = cboEntity.Text("Fin_Entity_Main_Code")
             prmJournalType.Value = "JAS"
-            prmJournalNo.Value = CType(txtJournalNo, FMerge_TextBox).Text
-            prmRemarks.Value = CType(txtRemarks, FMerge_TextBox).Text
+            prmJournalNo.Value = txtJournalNo.Text
+            prmRemarks.Value = txtRemarks.Text
             prmIncludeSegment.Value = chkIncludeSegment.Checked
             prmJournalDate.Value = dtDate.Value
 
@@ -220,7 +220,7 @@ dbInsert:
                 prmAggregateGroupCode.Value = 0
             End If
 
-            prmAggregateCode.Value = CType(txtAggregate, FMerge_TextBox).Text
+            prmAggregateCode.Value = txtAggregate.Text
             prmLoginId.Value = gLoginId
 
             ' The creation date and fiscal year for the audit entry are derived from the journal

@@ -100,7 +100,7 @@ Partial Public Class clsWProcessOBTB
                 Dim paraEqEntity As New SqlParameter("@EntityCode", SqlDbType.NVarChar, 50)
                 Dim paraEqPeriod As New SqlParameter("@PeriodCode", SqlDbType.NVarChar, 50)
                 paraEqGroup.Value = CStr(gCompanyCode)
-                paraEqEntity.Value = CStr(sEntityCode)
+                paraEqEntity.Value = sEntityCode
                 ' Reuses the period chosen above, passed as text, because these parameters are
                 ' NVarChar.
                 paraEqPeriod.Value = CStr(paraFromPeriod.Value)
