@@ -292,7 +292,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
         Dim dtCOASelected As DataTable
         Dim drvWorking() As DataRow
         Dim dgRowAdd As DataGridViewRow
-        Dim dt2 As DataTable
+        Dim dtEntities As DataTable
 
         ' The security check runs before any grid is touched, so a refused user keeps the previous
         ' results.
@@ -332,8 +332,8 @@ Partial Public Class M_AdvInterco_Elimination_Setup
         End With
 
         ' ** New DataTable
-        dt2 = New DataTable
-        With dt2
+        dtEntities = New DataTable
+        With dtEntities
             .Columns.Add("EntityCode", GetType(System.String))
             .Columns.Add("EntityDesc", GetType(System.String))
             .Columns.Add("EntityReference", GetType(System.String))
@@ -341,7 +341,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
 
         ' The sorted view lets Find detect an entity code already added, so an entity selected on
         ' several rows appears once. Codes are stored as strings, so the sort order is textual.
-        dtvSort = dt2.DefaultView
+        dtvSort = dtEntities.DefaultView
         dtvSort.Sort = "EntityCode"
 
         With dgDetailEntry
@@ -357,7 +357,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
                             drvDetailEntryView("EntityDesc") = clsExtended.IsDBStrNull(.Rows(intI).Cells("Description").Value)
                             drvDetailEntryView("EntityReference") = clsExtended.IsDBStrNull(.Rows(intI).Cells("EntityReference").Value)
 
-                            ' EndEdit commits the new row into dt2 so later Find calls see it.
+                            ' EndEdit commits the new row into dtEntities so later Find calls see it.
                             drvDetailEntryView.EndEdit()
                         End If
 

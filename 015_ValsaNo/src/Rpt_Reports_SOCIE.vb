@@ -198,8 +198,8 @@ Public Class Rpt_Reports_SOCIE
     ''' newly selected one.
     ''' </summary>
     Public Sub rdCheck_Others(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdYearToDate.CheckedChanged, rdYearToPeriod.CheckedChanged
-        Dim tmp As RadioButton = DirectCast(sender, RadioButton)
-        If tmp.Checked Then
+        Dim rdSender As RadioButton = DirectCast(sender, RadioButton)
+        If rdSender.Checked Then
             If rdYearToPeriod.Checked Then
                 clsExtended.gf_retrieveLookUpPeriod(cboFromPeriod, "Montly")
                 lblFromPeriod.Text = "Period"
@@ -215,8 +215,8 @@ Public Class Rpt_Reports_SOCIE
         End If
     End Sub
     Private Sub rdAnalysisQuarterly_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rdYearToQuarter.CheckedChanged
-        Dim tmp As RadioButton = DirectCast(sender, RadioButton)
-        If tmp.Checked Then
+        Dim rdSender As RadioButton = DirectCast(sender, RadioButton)
+        If rdSender.Checked Then
             lblFromPeriod.Text = "Quarter"
             ' The label text doubles as the lookup key, so changing the caption changes the
             ' lookup.

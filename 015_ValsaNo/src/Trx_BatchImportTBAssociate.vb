@@ -551,15 +551,15 @@ Public Class Trx_BatchImportTBAssociate
                 dgvDetails.CurrentCell = Nothing
 
                 Dim intIndex As Integer
-                Dim flag As Boolean
+                Dim blnAnySelected As Boolean
                 For intIndex = 0 To dgvDetails.RowCount - 1
                     If dgvDetails.Rows.Item(intIndex).Cells("Select").Value = True Then
-                        flag = True
+                        blnAnySelected = True
                         Exit For
                     End If
                 Next intIndex
 
-                If flag = True Then
+                If blnAnySelected = True Then
                     Dim intCounter As Integer
                     For intCounter = 0 To dgvDetails.RowCount - 1
                         If dgvDetails.Rows.Item(intCounter).Cells("Select").Value = False Then

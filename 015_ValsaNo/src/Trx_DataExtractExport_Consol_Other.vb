@@ -195,10 +195,10 @@ Public Class Trx_DataExtractExport_Consol_Other
                     ' Only this column is normalised. Its value becomes a whole number with group
                     ' separators, e.g. 1234.6 shows as "1,235" under an en-US culture.
                     If e.ColumnIndex = .Columns("NumberOfYrQtrPeriod").Index Then
-                        Dim temp As Double
+                        Dim dblPeriods As Double
                         With .Rows.Item(e.RowIndex).Cells(e.ColumnIndex)
-                            temp = FMergeBusiness.clsExtended.IsDBNumberNull(.Value)
-                            .Value = temp.ToString("N0")
+                            dblPeriods = FMergeBusiness.clsExtended.IsDBNumberNull(.Value)
+                            .Value = dblPeriods.ToString("N0")
                         End With
                     End If
 
