@@ -98,7 +98,7 @@ Partial Public Class Trx_CashFlow_Extra_Entry
                     pclsTrxCashFlowExtraEntry.gf_Initializeform(dgvCFMovGroup, dgvCFMovEntity, dgvTrfInOutGroup, dgvTrfInOutEntity, dgvCFManualForexGroup, dgvManualForexEntity)
 
                     ' The grids are opened only when both the entity and the period are chosen.
-                    If CType(cboEntity.Text, String) <> "" And CType(cboPeriod.Text, String) <> "" Then
+                    If cboEntity.Text <> "" And cboPeriod.Text <> "" Then
 
                         tabCashFlowExtra.SelectTab("TabCFMovGroup")
                         dgvCFMovEntity.Enabled = True

@@ -285,7 +285,7 @@ Public Class W_Batch_CashFlow_Simulation
 
 
                                                 'Audit Trail
-                                                If FMergeBusiness.clsExtended.gf_AuditTrialInsert(Me.Name, CStr(""), CStr(""), CStr(""), CStr(""), CStr(""), CStr(""), CStr(""), Me.cboEntity.Text, "", CStr(""), FiscalYear, FiscalPeriod, CStr(""), "Process Report", False, "") = False Then
+                                                If FMergeBusiness.clsExtended.gf_AuditTrialInsert(Me.Name, "", "", "", "", "", "", "", Me.cboEntity.Text, "", "", FiscalYear, FiscalPeriod, "", "Process Report", False, "") = False Then
                                                     ' A failed audit-trail insert leaves the sub at
                                                     ' once, so the remaining rows are not processed.
                                                     ' Finally still re-enables the form and stops the
