@@ -365,7 +365,7 @@ Partial Public Class M_AdvInterco_Elimination_Setup
         Call RetrieveFormData(sInterCoCode)
         bIsFormLoad = False
         txtIntercoDesc.Focus()
-        iDeleteDirty = 1
+        iDeleteDirty = IntegrityFlag.True
         Me.chkLockUnselect.Checked = True
         Me.chkInvLockUnselect.Checked = True
         ' Switching to the summary tab first makes selecting the details tab a real tab change,

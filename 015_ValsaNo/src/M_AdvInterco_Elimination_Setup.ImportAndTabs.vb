@@ -336,8 +336,8 @@ Out:
     End Sub
 
     Private Sub tabpDetails_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabpDetails.Leave
-        ' When this flag is 1, leaving the tab skips the save prompt entirely.
-        If iClickTime = 1 Then Exit Sub
+        ' When this flag is set, leaving the tab skips the save prompt entirely.
+        If iClickTime = IntegrityFlag.True Then Exit Sub
         ' The prompt only appears when focus moved to the tab strip, i.e. the user clicked another
         ' tab.
         If tabInfomation.Focused Then
