@@ -112,15 +112,15 @@ Public Class W_Batch_CashFlow_Extra
         If _intRetrieveDeleteRecord = 0 Then Exit Sub
 
         'set cursor
-        Dim data As System.Threading.Thread = Nothing
+        Dim thrProgress As System.Threading.Thread = Nothing
         ' The progress display runs on its own background thread while this thread is busy.
         ' IsBackground keeps it from holding the process open. The Finally stops it through
         ' LoadingCircle1.
-        data = New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf GlobalModule.BackgroundProcessBar))
+        thrProgress = New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf GlobalModule.BackgroundProcessBar))
         Me.Cursor = Cursors.WaitCursor
-        data.Priority = Threading.ThreadPriority.Highest
-        data.IsBackground = True
-        data.Start()
+        thrProgress.Priority = Threading.ThreadPriority.Highest
+        thrProgress.IsBackground = True
+        thrProgress.Start()
         Try
 
 
@@ -182,12 +182,12 @@ Public Class W_Batch_CashFlow_Extra
         Me.Refresh()
 
         'set cursor
-        Dim data As System.Threading.Thread = Nothing
-        data = New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf GlobalModule.BackgroundProcessBar))
+        Dim thrProgress As System.Threading.Thread = Nothing
+        thrProgress = New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf GlobalModule.BackgroundProcessBar))
         Me.Cursor = Cursors.WaitCursor
-        data.Priority = Threading.ThreadPriority.Highest
-        data.IsBackground = True
-        data.Start()
+        thrProgress.Priority = Threading.ThreadPriority.Highest
+        thrProgress.IsBackground = True
+        thrProgress.Start()
 
         Try
 
