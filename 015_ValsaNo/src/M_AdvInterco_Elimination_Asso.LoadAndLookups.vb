@@ -42,11 +42,11 @@ Partial Public Class M_AdvInterco_Elimination_Asso
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
         End Try
-        Dim blnSecurityAllowed1 As Boolean
+        Dim blnSecurityAllowed As Boolean
         ' The view permission is checked after the form is built, also when building it failed,
         ' and the form closes at once when it is refused.
-        blnSecurityAllowed1 = clsData.gf_ValidateAllowViewForm("AdvInterCoSetup", clsData.UserGroupId)
-        If Not blnSecurityAllowed1 Then
+        blnSecurityAllowed = clsData.gf_ValidateAllowViewForm("AdvInterCoSetup", clsData.UserGroupId)
+        If Not blnSecurityAllowed Then
             Me.Close()
         End If
     End Sub

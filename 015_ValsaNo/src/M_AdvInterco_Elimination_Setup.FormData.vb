@@ -365,22 +365,22 @@ Partial Public Class M_AdvInterco_Elimination_Setup
         ds_Existing.Dispose()
         ds_Existing = pclsclsMAdvIntercoEliminationSetup.gf_RetrieveRecord(sInterCoCode, "DetailsJournal")
 
-        Dim row2 As DataGridViewRow
+        Dim rowJournal As DataGridViewRow
         With ds_Existing
             If .Tables.Count > 0 Then
                 If .Tables(0).Rows.Count > 0 Then
                     dgCOAJournal.Rows.Add(.Tables(0).Rows.Count)
                     For i As Integer = 0 To .Tables(0).Rows.Count - 1
-                        row2 = dgCOAJournal.Rows(i)
+                        rowJournal = dgCOAJournal.Rows(i)
                         With .Tables(0).Rows(i)
-                            row2.Cells("AccountCode").Value = .Item("COA_Code")
-                            row2.Cells("AccountDesc").Value = .Item("Description")
-                            row2.Cells("AccountCode").Tag = .Item("Fin_COA_Code")
-                            row2.Cells("AccountDesc").Tag = .Item("Fin_COA_Code")
+                            rowJournal.Cells("AccountCode").Value = .Item("COA_Code")
+                            rowJournal.Cells("AccountDesc").Value = .Item("Description")
+                            rowJournal.Cells("AccountCode").Tag = .Item("Fin_COA_Code")
+                            rowJournal.Cells("AccountDesc").Tag = .Item("Fin_COA_Code")
                             ' A null debit or credit is formatted through IsDBNumberNull rather
                             ' than left blank.
-                            row2.Cells("Debit").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Item("Debit")), False)
-                            row2.Cells("Credit").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Item("Credit")), False)
+                            rowJournal.Cells("Debit").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Item("Debit")), False)
+                            rowJournal.Cells("Credit").Value = clsExtended.FormatNumber(clsExtended.IsDBNumberNull(.Item("Credit")), False)
                         End With
                     Next
                 End If

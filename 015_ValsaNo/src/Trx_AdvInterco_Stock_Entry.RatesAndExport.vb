@@ -156,7 +156,7 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
 
         Dim ldlgDiaResult As DialogResult
 
-        Dim sFileName2 As String
+        Dim sDefaultFileName As String
         Dim sFileName As String
         Dim sFilePath As String
         Try
@@ -169,7 +169,7 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
             oSplashThread.IsBackground = True
             oSplashThread.Start()
 
-            sFileName2 = ""
+            sDefaultFileName = ""
 
             ''8Jan Control the process will proceed only when user click ok after select the file path
             If pclsTrxAdvIntercoStockEntry.gf_ValidateBatchProcessUserSecurities Then
@@ -186,11 +186,11 @@ Partial Public Class Trx_AdvInterco_Stock_Entry
                                                                dgvUnrealisedProfit, lblUnrealProfit, True, cboImmediateHolding) Then
 
 
-                            sFileName2 = pclsTrxAdvIntercoStockEntry.gf_ExportDefaultFileName(cboEntity, cboPeriod)
+                            sDefaultFileName = pclsTrxAdvIntercoStockEntry.gf_ExportDefaultFileName(cboEntity, cboPeriod)
 
                             ' InputBox returns "" on Cancel, so cancelling shows the "enter the
                             ' file name" message.
-                            sFileName = InputBox("Please enter desired file name", "save As", sFileName2)
+                            sFileName = InputBox("Please enter desired file name", "save As", sDefaultFileName)
 
                             '4Jan If filename empty or validation failed, exit the sub
 

@@ -165,13 +165,13 @@ Public Class W_Batch_AdvIntercoAsso_UnrealProfit_ErrT
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click
-        Dim lngMessage2 As Integer
+        Dim intDeleteRecord As Integer
 
         If cboBatch.Text = "" Then Exit Sub
 
-        lngMessage2 = pclsBatchAdvIntercoAssoUnrealProfErrT.gf_RetrieveDeleteRecord(cboBatch.Text)
+        intDeleteRecord = pclsBatchAdvIntercoAssoUnrealProfErrT.gf_RetrieveDeleteRecord(cboBatch.Text)
         ' A result of 0 ends the delete without asking.
-        If lngMessage2 = 0 Then
+        If intDeleteRecord = 0 Then
             Exit Sub
         End If
 
@@ -184,7 +184,7 @@ Public Class W_Batch_AdvIntercoAsso_UnrealProfit_ErrT
         Try
 
             If pclsBatchAdvIntercoUnrealProfErrorTrack.gf_ValidateUserSecurities(False) = True Then
-                If clsData.gf_DeleteTrans(lngMessage2) = Windows.Forms.DialogResult.Yes Then
+                If clsData.gf_DeleteTrans(intDeleteRecord) = Windows.Forms.DialogResult.Yes Then
                     ' Delete works by unticking every row's Select and saving the batch through
                     ' gf_SaveRecord.
                     For i As Integer = 0 To dgvDetails.Rows.Count - 1
