@@ -91,7 +91,7 @@ Public Class M_Interco_TaxRate_SetupDetail
                 dgvDetail.Item(e.ColumnIndex, e.RowIndex).ErrorText = ""
                 ' Column 4 is rewritten through IsDBNumberNull and the number formatter after each
                 ' edit.
-                dgvDetail.Item(4, e.RowIndex).Value = gf_NumBoxFormatNumber(CObj(IsDBNumberNull(CObj(dgvDetail.Item(4, e.RowIndex).Value))))
+                dgvDetail.Item(4, e.RowIndex).Value = gf_NumBoxFormatNumber(IsDBNumberNull(dgvDetail.Item(4, e.RowIndex).Value))
             End If
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -146,7 +146,7 @@ Public Class M_Interco_TaxRate_SetupDetail
                         For i As Integer = 0 To .Rows.Count - 1
                             ' Writes the text exactly as shown in the box. The
                             ' same-as-previous-year button writes the numeric value instead.
-                            .Rows(i).Cells("TaxRate").Value = CStr(numDefaultTaxRate.Text)
+                            .Rows(i).Cells("TaxRate").Value = numDefaultTaxRate.Text
                         Next i
                     End With
                     blnUpdate = True
