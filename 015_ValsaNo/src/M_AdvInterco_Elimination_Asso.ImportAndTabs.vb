@@ -227,7 +227,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
             txtIntercoDesc.Focus()
             ' Reset after the checkbox change so that opening the details tab starts with no
             ' unsaved changes.
-            mblnDirty = 0
+            mblnDirty = clsData.Modified.No
             TabEntityCOASelection.SelectTab("TabpSetting")
         End If
     End Sub
@@ -250,7 +250,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                 chkInvLockUnselect.Checked = True
                 bIsFormLoad = False
                 bExitLoad = False
-                mblnDirty = 0
+                mblnDirty = clsData.Modified.No
             End If
         End If
     End Sub
@@ -277,7 +277,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
     Private Sub dgDetailEntry_CellValueChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgDetailEntry.CellValueChanged
         Dim iRowCount, i As Integer
         Dim strICCode, strICReference As String
-        mblnDirty = 1
+        mblnDirty = clsData.Modified.Yes
         With dgDetailEntry
             ' The column count guard ignores value changes raised while the grid is still being
             ' built.
@@ -332,7 +332,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
     End Sub
 
     Private Sub dgCOA_CellValueChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgCOA.CellValueChanged
-        mblnDirty = 1
+        mblnDirty = clsData.Modified.Yes
     End Sub
 
     Private Sub dgCOASelect_CellEndEdit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgCOASelect.CellEndEdit

@@ -73,7 +73,7 @@ Public Class M_AdvInterco_StockExclude_Setup
                         sInterCoCode = ""
                         sInterCoCopyCode = ""
                         iDeleteDirty = 0
-                        mblnDirty = 0
+                        mblnDirty = Modified.UnModify
                         TabEntityCOASelection.SelectTab("TabEntityExclude")
                         tabInfomation.SelectTab("tabpSummary")
                     End If
@@ -101,7 +101,7 @@ Public Class M_AdvInterco_StockExclude_Setup
                     ' list tab is shown so the error marks are visible.
                     If pclsTrxInterco.gf_ValidateDgDetail_dgCOAExclude(objErrorProvider, Me.dgCOAExclude) Then
                         .gf_SaveRecord(sInterCoCode, Me.txtCode, Me.txtIntercoDesc, Me.dgCOAExclude, Me.Name)
-                        mblnDirty = 0
+                        mblnDirty = Modified.UnModify
                         Me.Close()
                     Else
                         TabEntityCOASelection.SelectTab("TabpCOAExclude")
@@ -151,7 +151,7 @@ Public Class M_AdvInterco_StockExclude_Setup
 
                         Me.txtIntercoDesc.Focus()
                         TabEntityCOASelection.SelectTab("TabEntityExclude")
-                        mblnDirty = 0
+                        mblnDirty = Modified.UnModify
                     Else
                         TabEntityCOASelection.SelectTab("TabpCOAExclude")
                     End If
@@ -171,7 +171,7 @@ Public Class M_AdvInterco_StockExclude_Setup
         If dlgClose = Windows.Forms.DialogResult.Yes Then
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
         ElseIf dlgClose = Windows.Forms.DialogResult.No Then
-            mblnDirty = 0
+            mblnDirty = Modified.UnModify
         End If
         iClickTime = 0
 

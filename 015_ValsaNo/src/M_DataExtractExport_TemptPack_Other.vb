@@ -49,7 +49,7 @@ Public Class M_DataExtractExport_TemptPack_Other
             'Set validate securities before user press button add
             'If user not have right for add then button add will be disable
             pclsDataExtractExportTemptPack.gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, "20000", "200, 220")
-            mblnDirty = "0"
+            mblnDirty = Modified.No
             'IsLoadForm is False
             bIsLoadForm = False
         Catch ex As Exception

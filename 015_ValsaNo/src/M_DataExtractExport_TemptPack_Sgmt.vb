@@ -62,7 +62,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
                                                             "15000", "300, 400, 500, 600") 'cle769
             ' Initialising fills the text boxes and grid, which raises change events that mark the
             ' form dirty. The flag must be reset after that, not before.
-            mblnDirty = "0"
+            mblnDirty = Modified.No
             bIsLoadForm = False
             ' View permission is checked after initialising. Without it the form closes itself.
             Dim bAllowView As Boolean = clsData.gf_ValidateAllowViewForm("DataExtractExpSetup", clsData.UserGroupId, False)

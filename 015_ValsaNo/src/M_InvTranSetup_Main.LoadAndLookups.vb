@@ -62,7 +62,7 @@ Partial Public Class M_InvTranSetup_Main
         blnGenerateAmortized = False
         blnSaveGenerateValidate = False
 
-        mblnDirty = "0"
+        mblnDirty = Modified.No
 
         'Check User Right
         If Not clsData.gf_ValidateAllowViewForm("AdvInterCoSetup", clsData.UserGroupId, False) Then

@@ -20,7 +20,7 @@ Public Class M_OtherProfile
         Me.txtCurrentYear.Focus()
         ' Reset after filling the controls, so TextChanged events raised while loading do not
         ' count as unsaved edits.
-        mblnDirty = "0"
+        mblnDirty = Modified.No
 
         ' The permission check runs after the controls are filled, and a user without view rights
         ' has the form closed during Load.
@@ -66,7 +66,7 @@ Public Class M_OtherProfile
 
         Else
             Me.Close()
-            mblnDirty = 0
+            mblnDirty = Modified.No
         End If
     End Sub
 
@@ -85,7 +85,7 @@ Public Class M_OtherProfile
                 ' it stays open with the error marks shown.
                 If .gf_Validate(Me.ErrorProvider, Me.txtCurrentYear, Me.txtGroupName, Me.cboMI, Me.cboForex) = True Then
                     If .gf_SaveRecord(Me.txtCurrentYear, Me.txtGroupName, Me.cboMI, Me.cboForex, Me.Name) = True Then
-                        mblnDirty = 0
+                        mblnDirty = Modified.No
                         Me.Close()
                     End If
                 End If
@@ -95,7 +95,7 @@ Public Class M_OtherProfile
     End Sub
     Private Sub DataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
 Handles txtGroupName.TextChanged, txtCurrentYear.TextChanged, cboMI.TextChanged, cboForex.TextChanged
-        mblnDirty = 1
+        mblnDirty = Modified.Yes
         ' Any edit clears the marks left by the last validation.
         Me.ErrorProvider.Clear()
 

@@ -50,7 +50,7 @@ Public Class M_SOPLInvtAdj_Grp
 
             pclsMSOPLInvtAdjGrp.gf_IntializeForm(dgvSummary, Me.dgvSetup, sFinCode, Me.chkShowAll)
             ' This clears the dirty state raised while gf_IntializeForm filled the grid.
-            mblnDirty = "0"
+            mblnDirty = Modified.No
             bIsLoadForm = False
 
             'Check Allow View Form
@@ -66,7 +66,7 @@ Public Class M_SOPLInvtAdj_Grp
     Private Sub dgvSubCategory_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvSetup.CellValueChanged
         ' This is set before the bIsLoadForm check, so filling the grid also marks the form dirty.
         ' Every load path therefore clears mblnDirty only after its grid is filled.
-        mblnDirty = 1
+        mblnDirty = Modified.Yes
         If bIsLoadForm = False Then
             If e.RowIndex <> -1 Then
                 If dgvSetup.SelectedCells.Count > 0 Then
@@ -87,7 +87,7 @@ Public Class M_SOPLInvtAdj_Grp
         Me.txtCode.Focus()
 
         Me.bIsLoadForm = True
-        Me.mblnDirty = 0
+        Me.mblnDirty = Modified.No
 
     End Sub
 
@@ -102,7 +102,7 @@ Public Class M_SOPLInvtAdj_Grp
         ' The value 1 marks that a saved record is loaded. It is passed to the delete prompt and
         ' reset to 0 whenever the form is cleared.
         Me.iDeleteDirty = 1
-        mblnDirty = 0
+        mblnDirty = Modified.No
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click
@@ -122,7 +122,7 @@ Public Class M_SOPLInvtAdj_Grp
                             chkSelectAll.Checked = False
 
                             pclsMSOPLInvtAdjGrp.gf_IntializeForm(dgvSummary, Me.dgvSetup, sFinCode, Me.chkShowAll)
-                            Me.mblnDirty = 0
+                            Me.mblnDirty = Modified.No
                             Me.iDeleteDirty = 0
                             Me.txtCode.Focus()
                             Me.tabInfomation.SelectTab("tabpDetails")
@@ -141,7 +141,7 @@ Public Class M_SOPLInvtAdj_Grp
             If .gf_ValidateUserSecurities(True) Then
                 If .gf_Validate(Me.objErrorProvider, Me.txtCode, Me.txtDesc, Me.sFinCode, Me.dgvSetup) = True Then
                     If .gf_SaveRecord(Me.sFinCode, Me.txtCode, Me.txtDesc, Me.dgvSetup, Me.Name) Then
-                        Me.mblnDirty = 0
+                        Me.mblnDirty = Modified.No
                         Me.Close()
                     End If
                 End If
@@ -166,7 +166,7 @@ Public Class M_SOPLInvtAdj_Grp
                         pclsMSOPLInvtAdjGrp.gf_IntializeForm(dgvSummary, Me.dgvSetup, sFinCode, Me.chkShowAll)
                         Me.txtCode.Focus()
 
-                        Me.mblnDirty = 0
+                        Me.mblnDirty = Modified.No
                         Me.bIsLoadForm = False
 
                     End If
@@ -182,7 +182,7 @@ Public Class M_SOPLInvtAdj_Grp
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         ElseIf dlgClose = Windows.Forms.DialogResult.No Then
             ' The flag is cleared only when the user chose not to save.
-            Me.mblnDirty = 0
+            Me.mblnDirty = Modified.No
         End If
 
         iClickTime = 0
@@ -251,7 +251,7 @@ Public Class M_SOPLInvtAdj_Grp
                 Me.sFinCode = Me.dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_SOPLInvtAdjGrp_Code").Value
                 Call Me.RetrieveFormData(Me.sFinCode)
                 Me.iDeleteDirty = 1
-                mblnDirty = 0
+                mblnDirty = Modified.No
                 Me.iCurRow = Me.iCurRow - 1
             End If
         Catch ex As Exception
@@ -267,7 +267,7 @@ Public Class M_SOPLInvtAdj_Grp
                 Me.sFinCode = Me.dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_SOPLInvtAdjGrp_Code").Value
                 Call Me.RetrieveFormData(Me.sFinCode)
                 Me.iDeleteDirty = 1
-                mblnDirty = 0
+                mblnDirty = Modified.No
                 Me.iCurRow = Me.iCurRow + 1
             End If
         Catch ex As Exception
@@ -279,7 +279,7 @@ Public Class M_SOPLInvtAdj_Grp
                                                                                      txtCode.TextChanged, txtDesc.TextChanged
         ' Any typing in code or description marks the form dirty and clears earlier validation
         ' marks.
-        Me.mblnDirty = 1
+        Me.mblnDirty = Modified.Yes
         Me.objErrorProvider.Clear()
     End Sub
 
@@ -310,11 +310,11 @@ Public Class M_SOPLInvtAdj_Grp
             End With
             bIsLoadForm = False
             objErrorProvider.Clear()
-            Me.mblnDirty = 0
+            Me.mblnDirty = Modified.No
             iDeleteDirty = 0
         Else
             Me.txtCode.Focus()
-            Me.mblnDirty = 0
+            Me.mblnDirty = Modified.No
         End If
     End Sub
 
@@ -338,7 +338,7 @@ Public Class M_SOPLInvtAdj_Grp
                     .gf_IntializeForm(dgvSummary, Me.dgvSetup, sFinCode, Me.chkShowAll)
                 End With
                 objErrorProvider.Clear()
-                Me.mblnDirty = 0
+                Me.mblnDirty = Modified.No
                 Me.txtCode.Focus()
                 iDeleteDirty = 0
                 bIsLoadForm = False
@@ -352,7 +352,7 @@ Public Class M_SOPLInvtAdj_Grp
 
     Private Sub chkSelectAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSelectAll.CheckedChanged
         Try
-            Me.mblnDirty = 1
+            Me.mblnDirty = Modified.Yes
             objErrorProvider.Clear()
 
             With Me.dgvSetup

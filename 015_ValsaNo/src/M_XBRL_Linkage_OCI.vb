@@ -95,7 +95,7 @@ Public Class M_XBRL_Linkage_OCI
         ''' the tab shows again only while a source is selected.
         ''' </summary>
         Private Sub cboObreRixSource_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboObreRixSource.TextChanged
-            mblnDirty = 1
+            mblnDirty = Modified.Yes
             objErrorProvider.Clear()
             Call gs_ClearForm_Detail()
             cboValueType.Text = ""
@@ -120,7 +120,7 @@ Public Class M_XBRL_Linkage_OCI
         ''' A new set invalidates the section, item and element chain below it.
         ''' </summary>
         Private Sub cboXBRLSet_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboXBRLSet.TextChanged
-            mblnDirty = 1
+            mblnDirty = Modified.Yes
             objErrorProvider.Clear()
 
             Call gs_ClearSection()
@@ -158,7 +158,7 @@ Public Class M_XBRL_Linkage_OCI
 
         Private Sub cboXBRLSection_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboXBRLSection.TextChanged
 
-            mblnDirty = 1
+            mblnDirty = Modified.Yes
             objErrorProvider.Clear()
 
             ' A new section invalidates the item and its element data.
@@ -187,7 +187,7 @@ Public Class M_XBRL_Linkage_OCI
         ''' chkNotDefaultValueType to choose it by hand.
         ''' </summary>
         Private Sub cboXBRLItem_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboXBRLItem.TextChanged
-            mblnDirty = 1
+            mblnDirty = Modified.Yes
             objErrorProvider.Clear()
 
             Call gs_ClearElementData()              ' Reset element data
@@ -210,7 +210,7 @@ Public Class M_XBRL_Linkage_OCI
         ''' Changing the type always clears and disables the main and sub transactions first.
         ''' </summary>
         Private Sub cboTransType_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboTransType.TextChanged
-            mblnDirty = 1
+            mblnDirty = Modified.Yes
             objErrorProvider.Clear()
 
             Call gs_ClearOCIMainTranx()
@@ -246,7 +246,7 @@ Public Class M_XBRL_Linkage_OCI
         ''' and re-listed for it.
         ''' </summary>
         Private Sub cboOCIMainTransaction_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboOCIMainTransaction.TextChanged
-            mblnDirty = 1
+            mblnDirty = Modified.Yes
             objErrorProvider.Clear()
 
             Call gs_ClearOCISubTranx()
@@ -433,7 +433,7 @@ Public Class M_XBRL_Linkage_OCI
         Private Sub dgvItem_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvItem.CellValueChanged
             ' Marks the form dirty even while loading. This is why every load path resets
             ' mblnDirty afterwards.
-            mblnDirty = 1
+            mblnDirty = Modified.Yes
 
             With dgvItem
                 If bIsLoadForm = False Then
@@ -476,7 +476,7 @@ Public Class M_XBRL_Linkage_OCI
             Me.tabInfomation.SelectTab("tabpDetails")
             txtCode.Focus()
             ' Reset last, because the clearing above set it to 1.
-            mblnDirty = 0
+            mblnDirty = Modified.No
 
         End Sub
 
@@ -498,7 +498,7 @@ Public Class M_XBRL_Linkage_OCI
             bIsLoadForm = False
             Me.tabInfomation.SelectTab("tabpDetails")               'Change to Detail tab
             iDeleteDirty = 1
-            mblnDirty = 0
+            mblnDirty = Modified.No
 
         End Sub
 
@@ -518,7 +518,7 @@ Public Class M_XBRL_Linkage_OCI
 
                         bIsLoadForm = False
 
-                        mblnDirty = 0
+                        mblnDirty = Modified.No
                         iDeleteDirty = 0
                         Me.txtCode.Focus()
                         tabInfomation.SelectTab("tabpDetails")
@@ -535,7 +535,7 @@ Public Class M_XBRL_Linkage_OCI
                     If pclsMXBRLLinkageOCI.gf_SaveRecord(sFinCode, txtCode, txtDesc, cboObreRixSource, cboTransType, cboOCISubTransFrom, cboOCISubTransTo, cboXBRLItem, cboNature, chkNotDefaultValueType, cboValueType, dgvItem, Me.Name) Then
                         ' Reset before Close so the form no longer counts as having unsaved
                         ' changes.
-                        mblnDirty = 0
+                        mblnDirty = Modified.No
                         Me.Close()
                     End If
                 End If
@@ -559,7 +559,7 @@ Public Class M_XBRL_Linkage_OCI
                         bIsLoadForm = False
 
                         txtCode.Focus()
-                        mblnDirty = 0
+                        mblnDirty = Modified.No
 
                     End If
                 End If
@@ -577,7 +577,7 @@ Public Class M_XBRL_Linkage_OCI
                 tlbBsForm_ToolBarbtnSaveNClose_Click()
             ElseIf dlgClose = Windows.Forms.DialogResult.No Then
                 ' Reset only when the user chose not to save.
-                mblnDirty = 0
+                mblnDirty = Modified.No
             End If
             iClickTime = 0
 
@@ -656,7 +656,7 @@ Public Class M_XBRL_Linkage_OCI
                     End If
                     bIsLoadForm = False
                     iDeleteDirty = 1
-                    mblnDirty = 0
+                    mblnDirty = Modified.No
                     ' Updated only after the retrieve succeeds, so a failed load leaves the
                     ' position unchanged.
                     iCurRow = iCurRow - 1
@@ -684,7 +684,7 @@ Public Class M_XBRL_Linkage_OCI
                     End If
                     bIsLoadForm = False
                     iDeleteDirty = 1
-                    mblnDirty = 0
+                    mblnDirty = Modified.No
                     iCurRow = iCurRow + 1
                 End If
             Catch ex As Exception
@@ -696,13 +696,13 @@ Public Class M_XBRL_Linkage_OCI
         End Sub
 
         Private Sub DataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCode.TextChanged, txtDesc.TextChanged, cboOCISubTransTo.TextChanged, cboOCISubTransFrom.TextChanged, cboValueType.TextChanged, cboNature.TextChanged
-            mblnDirty = 1
+            mblnDirty = Modified.Yes
             objErrorProvider.Clear()
         End Sub
 
         Private Sub chkNotDefaultValueType_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkNotDefaultValueType.CheckedChanged
             Try
-                mblnDirty = 1
+                mblnDirty = Modified.Yes
                 objErrorProvider.Clear()
 
                 ' Ticking only unlocks the value type. Unticking discards the manual choice and
@@ -755,12 +755,12 @@ Public Class M_XBRL_Linkage_OCI
                 'clear all Error Provider
                 objErrorProvider.Clear()
 
-                mblnDirty = 0
+                mblnDirty = Modified.No
                 iDeleteDirty = 0
             Else
                 Me.txtCode.Focus()
                 Me.tabXBRL.SelectTab("TabLinkage")
-                mblnDirty = 0
+                mblnDirty = Modified.No
             End If
 
         End Sub
@@ -787,7 +787,7 @@ Public Class M_XBRL_Linkage_OCI
                     'clear all Error Provider
                     objErrorProvider.Clear()
 
-                    mblnDirty = 0
+                    mblnDirty = Modified.No
                     txtCode.Focus()
                     bIsLoadForm = False
                     iDeleteDirty = 0

@@ -44,7 +44,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
         blnDirty = True
         ' Setting up the controls above raises TextChanged handlers that set mblnDirty to 1, so it
         ' is reset to 0 only after all of them have run.
-        mblnDirty = 0
+        mblnDirty = Modified.No
         If False = clsData.gf_ValidateAllowViewForm("BacthImExStockTrans", clsData.UserGroupId, Nothing) Then : Me.Close() : End If
     End Sub
 
@@ -85,7 +85,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                                 If .gf_SaveRecord(dgvDetails, cboBatch.Text, txtImportLocation, Me.Name, False, cboExportOption, cboImportOption) Then
                                     clearForm()
                                     .gf_dgvInitialize(dgvDetails, 0)
-                                    mblnDirty = 0
+                                    mblnDirty = Modified.No
                                 End If
                             End If
                         End If
@@ -267,7 +267,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                             .gf_dgvInitialize(dgvDetails, 0)
                             ' clearForm fires TextChanged handlers that set mblnDirty, so it is
                             ' reset after the grid is rebuilt.
-                            mblnDirty = 0
+                            mblnDirty = Modified.No
                         End If
                     End If
                 End If
@@ -289,7 +289,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                         ' returns True and shows ExistBatchName, so the copy must take a new name.
                         blnCopy = True
                         cboBatch.Text = ""
-                        mblnDirty = 0
+                        mblnDirty = Modified.No
                         sBatchName = ""
                     End If
                 End If
@@ -343,7 +343,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                 ' With no unsaved edits, the typed batch loads straight away. With unsaved edits,
                 ' the user is asked whether to save the batch under sBatchName, unless this is a
                 ' copy or no earlier batch exists.
-                If mblnDirty = 0 Then
+                If mblnDirty = Modified.No Then
                     blnContinue = True
                 Else
                     If sBatchName <> "" Then
@@ -408,9 +408,9 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                             dgvDetails.SuspendLayout()
                             .gf_RetrieveRecord(dgvDetails, cboBatch, txtImportLocation, ChkAll, Me.Name, False, cboExportOption, cboImportOption, blnUnchanged, chkShowAll, False)
                             If blnUnchanged Then
-                                mblnDirty = 0
+                                mblnDirty = Modified.No
                             Else
-                                mblnDirty = 1
+                                mblnDirty = Modified.Yes
                             End If
                             dgvDetails.ResumeLayout()
                             dgvDetails.Visible = True
@@ -422,12 +422,12 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
                         ' A name that gf_RetrieveRecord does not accept is kept as a new batch and
                         ' marked dirty.
                         If cboBatch.Text.Trim <> sBatchName Then
-                            mblnDirty = 1
+                            mblnDirty = Modified.Yes
                         End If
                     End If
                 Else
                     If cboBatch.Text.Trim <> "" Then
-                        mblnDirty = 1
+                        mblnDirty = Modified.Yes
                     End If
                 End If
                 ' Recorded on every path, so re-validating the same text exits early at the check
@@ -446,7 +446,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
     Private Sub dgvDetailss_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetails.CellValueChanged
         ' Changes made in code while no cell is selected, such as after chkAll_CheckedChanged
         ' clears CurrentCell, do not mark the form dirty.
-        If dgvDetails.SelectedCells.Count > 0 Then mblnDirty = 1
+        If dgvDetails.SelectedCells.Count > 0 Then mblnDirty = Modified.Yes
     End Sub
     Private Sub dgvDetails_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetails.CellEnter
         With dgvDetails
@@ -488,7 +488,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
     Private Sub txtImportLocation_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtImportLocation.TextChanged
         ' control_TextChanged also handles this event and sets mblnDirty even when the text is
         ' cleared.
-        If txtImportLocation.Text <> "" Then mblnDirty = 1
+        If txtImportLocation.Text <> "" Then mblnDirty = Modified.Yes
     End Sub
     Private Sub chkShowAll_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkShowAll.CheckedChanged
         Try
@@ -503,7 +503,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
             Else
                 ChkAll.Checked = False
             End If
-            mblnDirty = 1
+            mblnDirty = Modified.Yes
         Catch ex As Exception
         Finally
         End Try
@@ -560,7 +560,7 @@ Public Class Trx_AdvInterco_Stock_Import_Batch
     End Sub
     Private Sub control_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboImportOption.TextChanged, txtImportLocation.TextChanged, cboExportOption.TextChanged
         objError.Clear()
-        mblnDirty = 1
+        mblnDirty = Modified.Yes
     End Sub
     ''' <summary>
     ''' Both option lookups sit at the same position and share one label, so exactly one of them is

@@ -51,7 +51,7 @@ Public Class Trx_EffectiveCOA
             '----- new add in business rule to avoid effective from will add new record allow row can added
             dgvSummary.lblAdd.Visible = False
             ClearForm()
-            mblnDirty = 0
+            mblnDirty = Modified.No
             dgvMapping.Enabled = True
             bIsLoadForm = False
 
@@ -110,7 +110,7 @@ Public Class Trx_EffectiveCOA
         End With
 
         cboEntity.Focus()
-        mblnDirty = 0
+        mblnDirty = Modified.No
         tabInfomation.SelectTab("tabpDetails")
     End Sub
 
@@ -127,7 +127,7 @@ Public Class Trx_EffectiveCOA
         tabInfomation.SelectTab("tabpDetails")
         cboEntity.Focus()
         iDeleteDirty = 1
-        mblnDirty = 0
+        mblnDirty = Modified.No
     End Sub
 
     Private Sub ClearForm()
@@ -166,7 +166,7 @@ Public Class Trx_EffectiveCOA
 
                             bIsLoadForm = False
 
-                            mblnDirty = 0
+                            mblnDirty = Modified.No
                             iDeleteDirty = 0
                             cboEntity.Focus()
                             tabInfomation.SelectTab("tabpDetails")
@@ -182,7 +182,7 @@ Public Class Trx_EffectiveCOA
         ' the form.
         iClickTime = 1
         Me.Close()
-        mblnDirty = 0
+        mblnDirty = Modified.No
         iClickTime = 0
     End Sub
 
@@ -314,7 +314,7 @@ Public Class Trx_EffectiveCOA
                 End If
 
                 iDeleteDirty = 1
-                mblnDirty = 0
+                mblnDirty = Modified.No
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
@@ -337,7 +337,7 @@ Public Class Trx_EffectiveCOA
                 End If
 
                 iDeleteDirty = 1
-                mblnDirty = 0
+                mblnDirty = Modified.No
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
@@ -357,12 +357,12 @@ Public Class Trx_EffectiveCOA
                 bIsLoadForm = False
             End With
             ErrorProvider.Clear()
-            mblnDirty = 0
+            mblnDirty = Modified.No
             iDeleteDirty = 0
 
         Else
             cboEntity.Focus()
-            mblnDirty = 0
+            mblnDirty = Modified.No
         End If
     End Sub
 
@@ -381,7 +381,7 @@ Public Class Trx_EffectiveCOA
                 .gf_IntializeForm(dgvSummary, dgvMapping, cboEntity, txtEffectiveYear, cboEffectivePeriod, lblEffectiveCOA)
                 ClearForm()
                 bIsLoadForm = False
-                mblnDirty = 0
+                mblnDirty = Modified.No
                 iDeleteDirty = 0
             End With
 

@@ -132,7 +132,7 @@ Public Class Trx_InvTELNODOR_Batch
                 Dim blnRetrieve As Boolean
                 Dim blnSave As Boolean
                 ' No unsaved changes: go straight to loading the typed name.
-                If mblnDirty = 0 Then 'Save successful or no data changed
+                If mblnDirty = Modified.No Then 'Save successful or no data changed
                     blnSave = True
                 Else
                     ' A previously loaded batch has unsaved changes: prompt to save it, unless in

@@ -46,7 +46,7 @@ Public Class Trx_OtherComprehensiveIcome_saveReccuring
             ClearForm()
             ' ClearForm changes both text boxes, which raises DataTextChanged and marks the form
             ' dirty, so the flag is reset only after clearing.
-            mblnDirty = "0"
+            mblnDirty = Modified.No
             txtCode.Focus()
             Dim blnAllowView As Boolean
             ' Users whose group may not view the OCITrans screen have the dialog closed as soon as
@@ -74,7 +74,7 @@ Public Class Trx_OtherComprehensiveIcome_saveReccuring
             tlbBsForm_ToolBarbtnSaveNClose_Click()
 
         ElseIf dlgClose = DialogResult.No Then
-            mblnDirty = 0
+            mblnDirty = Modified.No
         End If
     End Sub
 
@@ -89,7 +89,7 @@ Public Class Trx_OtherComprehensiveIcome_saveReccuring
                     If .gf_SaveRecord("", dgvDetails, cboEntity, cboInvestingCo, txtDescription, txtRemarks, txtCode, txtAggregate, cboPercentageOfShareholding, chkIsGroup, "Trx_OtherComprehensiveIcomeTemplate") = True Then
                         ' The flag is cleared before Close so the saved form no longer counts as
                         ' changed.
-                        mblnDirty = 0
+                        mblnDirty = Modified.No
                         Me.Close()
                     End If
                 End If
@@ -100,7 +100,7 @@ Public Class Trx_OtherComprehensiveIcome_saveReccuring
 
     Private Sub DataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDescription.TextChanged, txtCode.TextChanged
 
-        mblnDirty = 1
+        mblnDirty = Modified.Yes
         ' Any edit removes the error marks left by the last validation.
         ErrorProvider.Clear()
 
