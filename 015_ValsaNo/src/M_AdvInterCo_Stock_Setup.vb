@@ -17,13 +17,13 @@ Public Class M_AdvInterCo_Stock_Setup
     ''' and leaving the details tab clear it.
     ''' </summary>
     Dim sFinCOACopyCode As String      'to store auto generated Financial Year Code for display after copy
-    Dim iDeleteDirty As Integer ' UserStory-96 Added Delete button.
+    Dim iDeleteDirty As Integer
     ''' <summary>
     ''' 1 only while the Close button handler runs.
     ''' </summary>
-    Dim iClickTime As Integer                               ' *04
-    Dim iCurRow As Integer                                  ' *01
-    Dim objErrorProvider As New ErrorProvider               ' *02
+    Dim iClickTime As Integer
+    Dim iCurRow As Integer
+    Dim objErrorProvider As New ErrorProvider
 
 
     Public Sub New()
@@ -189,7 +189,7 @@ Public Class M_AdvInterCo_Stock_Setup
         'declare Form Variables and property variables
         sFinCode = ""                                           'set Auto Generate Code as empty
         iDeleteDirty = 0
-        sFinCOACopyCode = ""                                    '*01 Initailly, Copy Code is empty
+        sFinCOACopyCode = ""                                    ' Initailly, Copy Code is empty
         pclsMAdvInterCoStockSetup.gf_ClearForm(Me)         'Clear Form
         pclsMAdvInterCoStockSetup.gf_IntializeForm(dgvSummary, cboSales, cboPurchase, cboInventory _
                   , cboUnrealProf, cboDeferTax, cboTaxExp, dgvEntities, cboNCIBS, cboNCIIS, dgvJV)
@@ -204,13 +204,13 @@ Public Class M_AdvInterCo_Stock_Setup
             Exit Sub
         End If
         ' iCurRow is the summary row shown in the details tab. Up and Down move relative to it.
-        iCurRow = dgvSummary.dgvData.CurrentRow.Index                           '*01
+        iCurRow = dgvSummary.dgvData.CurrentRow.Index
         sFinCode = dgvSummary.dgvData.CurrentRow.Cells("Fin_Adv_StockCode").Value      'set AutoGenerate Code with Selected ID
         RetrieveFormData(sFinCode)                              'call Onetime at retrive data with COACode
         tabInfomation.SelectTab("tabpDetails")                  'point to the detail tab
         ' iDeleteDirty is 1 only while a saved record is loaded. Add, copy, delete and clearing
         ' set it back to 0. It is passed to gf_DeleteInfo.
-        iDeleteDirty = 1 ' UserStory-96 Added Delete button.
+        iDeleteDirty = 1
         mblnDirty = clsData.Modified.NotModified
     End Sub
 
@@ -224,17 +224,17 @@ Public Class M_AdvInterCo_Stock_Setup
                         ' The form is reset only after a successful delete. A refused or failed
                         ' delete leaves the record loaded.
                         If .gf_DeleteRecord(sFinCode, True, Me.Name) Then
-                            .gf_ClearForm(Me)                                            '*03
+                            .gf_ClearForm(Me)
                             .gf_IntializeForm(dgvSummary, cboSales, cboPurchase, cboInventory _
                                   , cboUnrealProf, cboDeferTax, cboTaxExp, dgvEntities, cboNCIBS, cboNCIIS, dgvJV)
                             mblnDirty = clsData.Modified.NotModified
-                            iDeleteDirty = 0                                          '*03
+                            iDeleteDirty = 0
                             txtCode.Focus()
-                            tabAdvanceInterco.SelectTab("TabAccSetup")          '*03
-                            tabInfomation.SelectTab("tabpDetails")             '*03
+                            tabAdvanceInterco.SelectTab("TabAccSetup")
+                            tabInfomation.SelectTab("tabpDetails")
                         End If
 
-                    End If                         '*03
+                    End If
                 End If
             End If
         End With
@@ -295,7 +295,7 @@ Public Class M_AdvInterCo_Stock_Setup
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         'Close the Form
-        iClickTime = 1                                          '*04
+        iClickTime = 1
         ' Yes goes through the full Save & Close path, including security and validation checks.
         ' If these fail, the form stays open.
         Dim dlgClose As DialogResult = clsData.gf_CloseForm(Me, mblnDirty)
@@ -304,7 +304,7 @@ Public Class M_AdvInterCo_Stock_Setup
         ElseIf dlgClose = DialogResult.No Then
             mblnDirty = clsData.Modified.NotModified
         End If
-        iClickTime = 0                                          '*04
+        iClickTime = 0
     End Sub
     Private Sub tlbBsForm_ToolBarbtnDown_Click() Handles tlbBsForm.ToolBarbtnDown_Click
         'To Navigate to Next
@@ -372,7 +372,6 @@ Public Class M_AdvInterCo_Stock_Setup
         End With
     End Sub
 
-    '*01  - ADD BEGIN --------------------
     Private Sub tlbBsForm_TToolBarbtnCopy_Click() Handles tlbBsForm.ToolBarbtnCopy_Click
         'OVERRIDE as Copy record need to remain unsaved
         'Copy the information from displayed field to another new field
@@ -400,9 +399,7 @@ Public Class M_AdvInterCo_Stock_Setup
             End If
         End If
     End Sub
-    '*01  - ADD END -----------------
 
-    '*01  - ADD BEGIN --------------------
     Private Sub NavigateUp()
         'To Navigate to Previous
         Try
@@ -438,7 +435,6 @@ Public Class M_AdvInterCo_Stock_Setup
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
-    '*01  - ADD END --------------------
 
     Private Sub DataTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboSales.TextChanged, cboPurchase.TextChanged, cboInventory.TextChanged, cboUnrealProf.TextChanged, cboDeferTax.TextChanged, cboTaxExp.TextChanged, txtCode.TextChanged, txtDesc.TextChanged, cboNCIBS.TextChanged, cboNCIIS.TextChanged
         'When detail changed
@@ -487,9 +483,9 @@ Public Class M_AdvInterCo_Stock_Setup
             ' Close sets iClickTime to 1 before prompting and back to 0 after. While it is 1 this
             ' handler stops here, so closing the form does not raise a second save prompt or clear
             ' the form as the details tab loses focus.
-            If iClickTime = 1 Then              '*04  -Add if Condition
-                Exit Sub                        '*04
-            End If                              '*04
+            If iClickTime = 1 Then
+                Exit Sub
+            End If
 
             ' Focus on the tab strip means the user clicked the summary tab. Yes saves through
             ' Save & New, which also reloads a pending copy source. Any other answer discards the

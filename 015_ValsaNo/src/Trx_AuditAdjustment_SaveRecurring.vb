@@ -49,7 +49,7 @@ Public Class Trx_AuditAdjustment_SaveRecurring
         Try
 
             '-------------------------------------------------------------------
-            'Bug 1081 Check if user is allowed to view this form
+            'Check if user is allowed to view this form
             '-------------------------------------------------------------------
             blnIsAllowView = clsData.gf_ValidateAllowViewForm("PreTBAdjJr", clsData.UserGroupId, False)
             ' Setup is skipped when the user may not view the form.
@@ -87,9 +87,8 @@ Public Class Trx_AuditAdjustment_SaveRecurring
 
     Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
 
-        Dim blnIsValid As Boolean     'Bug 1081
+        Dim blnIsValid As Boolean
         With pclsAuditAdjustmentTemplate
-            'Bug 1081
             blnIsValid = .gf_ValidateUserSecurities("PreTBAdjJr", True)
             If blnIsValid = False Then
                 Exit Sub
