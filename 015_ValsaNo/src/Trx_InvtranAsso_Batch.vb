@@ -748,9 +748,9 @@ Public Class Trx_InvtranAsso_Batch
                                                                     strClassName = "Trx_JournalEntry"
 
                                                                     ' Create an assembly object referencing the already loaded assembly.
-                                                                    Dim a As System.Reflection.AssemblyName
-                                                                    a = New System.Reflection.AssemblyName
-                                                                    a.CodeBase = Application.StartupPath & "\" & strAssemblyName & ".exe"
+                                                                    Dim asmName As System.Reflection.AssemblyName
+                                                                    asmName = New System.Reflection.AssemblyName
+                                                                    asmName.CodeBase = Application.StartupPath & "\" & strAssemblyName & ".exe"
                                                                     ' Loads ObreRix.exe from the application folder
                                                                     ' at run time. The type name is matched ignoring
                                                                     ' case, and an unknown type throws instead of
@@ -758,7 +758,7 @@ Public Class Trx_InvtranAsso_Batch
                                                                     ' caught below, so such an exception leaves the
                                                                     ' handler after Finally, with this unit already
                                                                     ' committed.
-                                                                    Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.Load(a)
+                                                                    Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.Load(asmName)
                                                                     Me.BringToFront()
                                                                     Dim myIns As Form = Nothing, myType As Type
 

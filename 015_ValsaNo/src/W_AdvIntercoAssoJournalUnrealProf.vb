@@ -345,9 +345,9 @@ Public Class W_AdvIntercoAssoJournalUnrealProf
                 Dim frm As Form = Nothing
                 ' With throwOnError True, a missing type throws instead of returning Nothing. The
                 ' Catch then ends the step and shows the error.
-                Dim tt As Type = assembly.GetType(strAssembly & "." & strTable, True, True)
-                If tt Is Nothing = False Then
-                    frm = DirectCast(Activator.CreateInstance(tt), Form)
+                Dim frmType As Type = assembly.GetType(strAssembly & "." & strTable, True, True)
+                If frmType Is Nothing = False Then
+                    frm = DirectCast(Activator.CreateInstance(frmType), Form)
                     frm.StartPosition = FormStartPosition.CenterScreen
                     ' The call is late-bound, so the arguments must match
                     ' gf_LoadWizardSegmentResult by position. There are fifteen of them, and
