@@ -145,7 +145,7 @@ Partial Public Class M_AdvInterco_Elimination_Asso
         Dim dsEffective As DataSet
         Dim dtEffective As DataTable
         Dim drEffective As DataRow
-        Dim intEntity As String
+        Dim strEntityCode As String
         Dim dgvrEffective As DataGridViewRow
 
         If Not pclsMAdvIntercoEliminationAsso.gf_ValidateBatchProcessUserSecurities Then Exit Sub
@@ -225,11 +225,11 @@ Partial Public Class M_AdvInterco_Elimination_Asso
                     drEffective = .Rows(intRow)
                     If Not IsDBStrNull(drEffective("Fin_Interco_EntityCode")) = String.Empty Then
                         If drEffective("EntityReference") = "No" Then
-                            intEntity = drEffective("Fin_Interco_EntityCode")
+                            strEntityCode = drEffective("Fin_Interco_EntityCode")
                             ' Effective figures are worked out from the values now in
                             ' dgvShareholding, so that grid must be filled and pass validation
                             ' first.
-                            pclsMAdvIntercoEliminationAsso.gs_RetrieveEffectivePercentage(intEntity, cboInvestingCo, drEffective("EntityReference"), dtEffective, intRow, dgvShareholding)
+                            pclsMAdvIntercoEliminationAsso.gs_RetrieveEffectivePercentage(strEntityCode, cboInvestingCo, drEffective("EntityReference"), dtEffective, intRow, dgvShareholding)
                         End If
                     End If
                     drEffective = Nothing

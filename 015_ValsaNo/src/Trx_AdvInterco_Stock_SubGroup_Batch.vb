@@ -48,11 +48,11 @@ Public Class Trx_AdvInterco_Stock_SubGroup_Batch
         blnCopy = False
         blnDirty = True
         mblnDirty = Modified.NotModified
-        Dim lngAllowRetrieveForm As Boolean
+        Dim blnAllowRetrieveForm As Boolean
         ' The view right is checked after the form is fully set up. The form closes at once if the
         ' user group lacks it.
-        lngAllowRetrieveForm = clsData.gf_ValidateAllowViewForm("BacthImExStockTrans", clsData.UserGroupId)
-        If lngAllowRetrieveForm = False Then
+        blnAllowRetrieveForm = clsData.gf_ValidateAllowViewForm("BacthImExStockTrans", clsData.UserGroupId)
+        If blnAllowRetrieveForm = False Then
             Me.Close()
         End If
     End Sub

@@ -265,15 +265,15 @@ Public Class Trx_BatchImportTB
     End Sub
 
     Private Sub dgvDetails_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetails.CellEndEdit
-        Dim lngExtension As String
+        Dim strFileType As String
         With Me.dgvDetails
             If .Columns(e.ColumnIndex).Name = "FileName" Then
                 If clsExtended.IsDBStrNull(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) <> "" Then
-                    lngExtension = pclsTrx_BatchImportTB.gf_GetImportFileType(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
+                    strFileType = pclsTrx_BatchImportTB.gf_GetImportFileType(.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
                     ' Percentage is editable only when gf_GetImportFileType reports "Fingroup.bz".
                     ' Any other type, or an empty name, clears the value and locks it, with beige
                     ' marking the locked cell.
-                    If lngExtension = "Fingroup.bz" Then
+                    If strFileType = "Fingroup.bz" Then
                         .Rows(e.RowIndex).Cells("Percentage").ReadOnly = False
                         .Rows(e.RowIndex).Cells("Percentage").Style.BackColor = Color.White
                     Else

@@ -11,19 +11,19 @@ Partial Public Class Trx_Compare_Tool
 #Region " dgvGoToL4DGVCommon "
     Private Sub dgvGoToL4DGVCommon(ByRef sFinCode As String)
         Dim i As Integer
-        Dim blnMatchRow As Integer = 0
+        Dim intMatchRow As Integer = 0
 
         If dgvLevel4.Rows.Count > 0 Then
             For i = 0 To dgvLevel4.Rows.Count - 1
                 ' Codes are matched on the cell's Tag, not on its displayed Value.
                 If dgvLevel4.Rows(i).Cells("COA_Code").Tag = sFinCode Then
-                    blnMatchRow = i
+                    intMatchRow = i
                     Exit For
                 End If
             Next
-            ' If no row's Tag matches sFinCode, blnMatchRow keeps its start value of 0, so the
+            ' If no row's Tag matches sFinCode, intMatchRow keeps its start value of 0, so the
             ' first level 4 row is selected instead.
-            iL4DGVSelectRowIndex = blnMatchRow
+            iL4DGVSelectRowIndex = intMatchRow
             blnL4DGVSelectCell = True
             ' The target row may have been hidden by the level 4 filters, so it is made visible
             ' before its cell is selected.
