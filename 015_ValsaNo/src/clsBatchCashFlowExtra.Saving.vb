@@ -163,7 +163,7 @@ Partial Public Class clsBatchCashFlowExtra
     ''' </summary>
     Private Function pf_SaveMovementGroup(ByRef sFinCode As String, ByRef dtblMvGroup As DataTable, ByRef sErrorMsg As String) As Boolean
         Dim sql As String
-        Dim Session As SqlParameter
+        Dim Fin_CashFlow_Extra_Import_Code As SqlParameter
         Dim Fin_SubCategoryCode As SqlParameter
         Dim Fin_TransactionHeaderCode As SqlParameter
         Dim Amount As SqlParameter
@@ -177,7 +177,7 @@ Partial Public Class clsBatchCashFlowExtra
 
             sql = "Finproc_Trx_CashFlow_Extra_Import_Mv_GroupInsert"
 
-            Session = New SqlParameter("@Fin_CashFlow_Extra_Import_Code", SqlDbType.Int)
+            Fin_CashFlow_Extra_Import_Code = New SqlParameter("@Fin_CashFlow_Extra_Import_Code", SqlDbType.Int)
             Fin_SubCategoryCode = New SqlParameter("@Fin_SubCategoryCode", SqlDbType.Int)
             Fin_TransactionHeaderCode = New SqlParameter("@Fin_TransactionHeaderCode", SqlDbType.Int)
             Amount = New SqlParameter("@Amount", SqlDbType.Decimal)
@@ -185,12 +185,12 @@ Partial Public Class clsBatchCashFlowExtra
             xTable = dtblMvGroup
             If xTable.Rows.Count > 0 Then
                 For i = 0 To xTable.Rows.Count - 1
-                    Session.Value = sFinCode
+                    Fin_CashFlow_Extra_Import_Code.Value = sFinCode
                     Fin_SubCategoryCode.Value = xTable.Rows(i).Item("Fin_SubCategoryCode")
                     Fin_TransactionHeaderCode.Value = xTable.Rows(i).Item("Fin_TransactionHeaderCode")
                     Amount.Value = clsExtended.IsDBNumberNull(xTable.Rows(i).Item("Amount"))
 
-                    gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sql, Session, Fin_SubCategoryCode, _
+                    gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sql, Fin_CashFlow_Extra_Import_Code, Fin_SubCategoryCode, _
                                               Fin_TransactionHeaderCode, Amount)
 
 
@@ -209,7 +209,7 @@ Partial Public Class clsBatchCashFlowExtra
     ''' </summary>
     Private Function pf_SaveMovementEntity(ByRef sFinCode As String, ByRef dtblMvEntity As DataTable, ByRef sErrorMsg As String) As Boolean
         Dim sql As String
-        Dim Session As SqlParameter
+        Dim Fin_CashFlow_Extra_Import_Code As SqlParameter
         Dim Fin_SubCategoryCode As SqlParameter
         Dim Fin_TransactionHeaderCode As SqlParameter
         Dim Amount As SqlParameter
@@ -228,7 +228,7 @@ Partial Public Class clsBatchCashFlowExtra
 
             sql = "Finproc_Trx_CashFlow_Extra_Import_Mv_EntityInsert"
 
-            Session = New SqlParameter("@Fin_CashFlow_Extra_Import_Code", SqlDbType.Int)
+            Fin_CashFlow_Extra_Import_Code = New SqlParameter("@Fin_CashFlow_Extra_Import_Code", SqlDbType.Int)
             Fin_SubCategoryCode = New SqlParameter("@Fin_SubCategoryCode", SqlDbType.Int)
             Fin_TransactionHeaderCode = New SqlParameter("@Fin_TransactionHeaderCode", SqlDbType.Int)
             Amount = New SqlParameter("@Amount", SqlDbType.Decimal)
@@ -242,7 +242,7 @@ Partial Public Class clsBatchCashFlowExtra
             xTable = dtblMvEntity
             If xTable.Rows.Count > 0 Then
                 For i = 0 To xTable.Rows.Count - 1
-                    Session.Value = sFinCode
+                    Fin_CashFlow_Extra_Import_Code.Value = sFinCode
                     Fin_SubCategoryCode.Value = xTable.Rows(i).Item("Fin_SubCategoryCode")
                     Fin_TransactionHeaderCode.Value = xTable.Rows(i).Item("Fin_TransactionHeaderCode")
                     Amount.Value = clsExtended.IsDBNumberNull(xTable.Rows(i).Item("Amount"))
@@ -269,7 +269,7 @@ Partial Public Class clsBatchCashFlowExtra
 
                     ManualEquityRate.Value = blnManualEquityRate
 
-                    gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sql, Session, Fin_SubCategoryCode, _
+                    gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sql, Fin_CashFlow_Extra_Import_Code, Fin_SubCategoryCode, _
                                               Fin_TransactionHeaderCode, Amount, ExchangeRate, ManualRate, _
                                               LocalAmount, EquityRate, ManualEquityRate)
 
@@ -289,7 +289,7 @@ Partial Public Class clsBatchCashFlowExtra
     ''' </summary>
     Private Function pf_SaveTrfGroup(ByRef sFinCode As String, ByRef dtblTrfGroup As DataTable, ByRef sErrorMsg As String) As Boolean
         Dim sql As String
-        Dim Session As SqlParameter
+        Dim Fin_CashFlow_Extra_Import_Code As SqlParameter
         Dim DrFin_COA_Code As SqlParameter
         Dim CrFin_COA_Code As SqlParameter
         Dim Amount As SqlParameter
@@ -303,7 +303,7 @@ Partial Public Class clsBatchCashFlowExtra
 
             sql = "Finproc_Trx_CashFlow_Extra_Import_Trf_GroupInsert"
 
-            Session = New SqlParameter("@Fin_CashFlow_Extra_Import_Code", SqlDbType.Int)
+            Fin_CashFlow_Extra_Import_Code = New SqlParameter("@Fin_CashFlow_Extra_Import_Code", SqlDbType.Int)
             DrFin_COA_Code = New SqlParameter("@DrFin_COA_Code", SqlDbType.Int)
             CrFin_COA_Code = New SqlParameter("@CrFin_COA_Code", SqlDbType.Int)
             Amount = New SqlParameter("@Amount", SqlDbType.Decimal)
@@ -311,12 +311,12 @@ Partial Public Class clsBatchCashFlowExtra
             xTable = dtblTrfGroup
             If xTable.Rows.Count > 0 Then
                 For i = 0 To xTable.Rows.Count - 1
-                    Session.Value = sFinCode
+                    Fin_CashFlow_Extra_Import_Code.Value = sFinCode
                     DrFin_COA_Code.Value = xTable.Rows(i).Item("DrFin_COA_Code")
                     CrFin_COA_Code.Value = xTable.Rows(i).Item("CrFin_COA_Code")
                     Amount.Value = clsExtended.IsDBNumberNull(xTable.Rows(i).Item("Amount"))
 
-                    gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sql, Session, DrFin_COA_Code, _
+                    gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sql, Fin_CashFlow_Extra_Import_Code, DrFin_COA_Code, _
                                               CrFin_COA_Code, Amount)
 
 
@@ -335,7 +335,7 @@ Partial Public Class clsBatchCashFlowExtra
     ''' </summary>
     Private Function pf_SaveTrfEntity(ByRef sFinCode As String, ByRef dtblTrfEntity As DataTable, ByRef sErrorMsg As String) As Boolean
         Dim sql As String
-        Dim Session As SqlParameter
+        Dim Fin_CashFlow_Extra_Import_Code As SqlParameter
         Dim DrFin_COA_Code As SqlParameter
         Dim CrFin_COA_Code As SqlParameter
         Dim Amount As SqlParameter
@@ -354,7 +354,7 @@ Partial Public Class clsBatchCashFlowExtra
 
             sql = "Finproc_Trx_CashFlow_Extra_Import_Trf_EntityInsert"
 
-            Session = New SqlParameter("@Fin_CashFlow_Extra_Import_Code", SqlDbType.Int)
+            Fin_CashFlow_Extra_Import_Code = New SqlParameter("@Fin_CashFlow_Extra_Import_Code", SqlDbType.Int)
             DrFin_COA_Code = New SqlParameter("@DrFin_COA_Code", SqlDbType.Int)
             CrFin_COA_Code = New SqlParameter("@CrFin_COA_Code", SqlDbType.Int)
             Amount = New SqlParameter("@Amount", SqlDbType.Decimal)
@@ -368,7 +368,7 @@ Partial Public Class clsBatchCashFlowExtra
             xTable = dtblTrfEntity
             If xTable.Rows.Count > 0 Then
                 For i = 0 To xTable.Rows.Count - 1
-                    Session.Value = sFinCode
+                    Fin_CashFlow_Extra_Import_Code.Value = sFinCode
                     DrFin_COA_Code.Value = xTable.Rows(i).Item("DrFin_COA_Code")
                     CrFin_COA_Code.Value = xTable.Rows(i).Item("CrFin_COA_Code")
                     Amount.Value = clsExtended.IsDBNumberNull(xTable.Rows(i).Item("Amount"))
@@ -393,7 +393,7 @@ Partial Public Class clsBatchCashFlowExtra
                     ManualEquityRate.Value = blnManualEquityRate
 
 
-                    gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sql, Session, DrFin_COA_Code, _
+                    gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sql, Fin_CashFlow_Extra_Import_Code, DrFin_COA_Code, _
                                               CrFin_COA_Code, Amount, ExchangeRate, ManualRate, _
                                               LocalAmount, EquityRate, ManualEquityRate)
 
@@ -412,7 +412,7 @@ Partial Public Class clsBatchCashFlowExtra
     ''' </summary>
     Private Function pf_SaveManualForexGroup(ByRef sFinCode As String, ByRef dtblManualGroup As DataTable, ByRef sErrorMsg As String) As Boolean
         Dim sql As String
-        Dim Session As SqlParameter
+        Dim Fin_CashFlow_Extra_Import_Code As SqlParameter
         Dim Fin_SubCategoryCode As SqlParameter
         Dim Amount As SqlParameter
         Dim LocalAmount As SqlParameter
@@ -427,7 +427,7 @@ Partial Public Class clsBatchCashFlowExtra
 
             sql = "Finproc_Trx_CashFlow_Extra_Import_ManualForex_GroupInsert"
 
-            Session = New SqlParameter("@Fin_CashFlow_Extra_Import_Code", SqlDbType.Int)
+            Fin_CashFlow_Extra_Import_Code = New SqlParameter("@Fin_CashFlow_Extra_Import_Code", SqlDbType.Int)
             Fin_SubCategoryCode = New SqlParameter("@Fin_SubCategoryCode", SqlDbType.Int)
             Amount = New SqlParameter("@Amount", SqlDbType.Decimal)
             EffectPostingOne = New SqlParameter("@EffectPostingOne", SqlDbType.Bit)
@@ -437,7 +437,7 @@ Partial Public Class clsBatchCashFlowExtra
             xTable = dtblManualGroup
             If xTable.Rows.Count > 0 Then
                 For i = 0 To xTable.Rows.Count - 1
-                    Session.Value = sFinCode
+                    Fin_CashFlow_Extra_Import_Code.Value = sFinCode
                     Fin_SubCategoryCode.Value = xTable.Rows(i).Item("Fin_SubCategoryCode")
                     Amount.Value = clsExtended.IsDBNumberNull(xTable.Rows(i).Item("Amount"))
 
@@ -457,7 +457,7 @@ Partial Public Class clsBatchCashFlowExtra
                         EffectPostingTwo.Value = True
                     End If
 
-                    gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sql, Session, Fin_SubCategoryCode, _
+                    gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sql, Fin_CashFlow_Extra_Import_Code, Fin_SubCategoryCode, _
                                               Amount, EffectPostingOne, LocalAmount, EffectPostingTwo)
 
 
@@ -475,7 +475,7 @@ Partial Public Class clsBatchCashFlowExtra
     ''' </summary>
     Private Function pf_SaveManualForexEntity(ByRef sFinCode As String, ByRef dtblManualEntity As DataTable, ByRef sErrorMsg As String) As Boolean
         Dim sql As String
-        Dim Session As SqlParameter
+        Dim Fin_CashFlow_Extra_Import_Code As SqlParameter
         Dim Fin_SubCategoryCode As SqlParameter
         Dim Amount As SqlParameter
         Dim LocalAmount As SqlParameter
@@ -490,7 +490,7 @@ Partial Public Class clsBatchCashFlowExtra
 
             sql = "Finproc_Trx_CashFlow_Extra_Import_ManualForex_EntityInsert"
 
-            Session = New SqlParameter("@Fin_CashFlow_Extra_Import_Code", SqlDbType.Int)
+            Fin_CashFlow_Extra_Import_Code = New SqlParameter("@Fin_CashFlow_Extra_Import_Code", SqlDbType.Int)
             Fin_SubCategoryCode = New SqlParameter("@Fin_SubCategoryCode", SqlDbType.Int)
             Amount = New SqlParameter("@Amount", SqlDbType.Decimal)
             EffectPostingOne = New SqlParameter("@EffectPostingOne", SqlDbType.Bit)
@@ -500,7 +500,7 @@ Partial Public Class clsBatchCashFlowExtra
             xTable = dtblManualEntity
             If xTable.Rows.Count > 0 Then
                 For i = 0 To xTable.Rows.Count - 1
-                    Session.Value = sFinCode
+                    Fin_CashFlow_Extra_Import_Code.Value = sFinCode
                     Fin_SubCategoryCode.Value = xTable.Rows(i).Item("Fin_SubCategoryCode")
                     Amount.Value = clsExtended.IsDBNumberNull(xTable.Rows(i).Item("Amount"))
 
@@ -518,7 +518,7 @@ Partial Public Class clsBatchCashFlowExtra
                         EffectPostingTwo.Value = True
                     End If
 
-                    gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sql, Session, Fin_SubCategoryCode, _
+                    gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sql, Fin_CashFlow_Extra_Import_Code, Fin_SubCategoryCode, _
                                               Amount, EffectPostingOne, LocalAmount, EffectPostingTwo)
 
 
