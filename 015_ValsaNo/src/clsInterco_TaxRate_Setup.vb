@@ -863,7 +863,7 @@ Public Class clsInterco_TaxRate_Setup
                                     ' Year rows are matched to grid rows by Fin_Year_Code. Grid
                                     ' years with no saved detail keep an empty rate.
                                     If clsExtended.IsDBNumberNull(.Rows(k)("Fin_Year_Code")) = dgvDetail.Rows(iTemp).Cells("Fin_Year_Code").Value Then
-                                        dgvDetail.Rows(iTemp).Cells("TaxRate").Value = clsExtend.gf_NumBoxFormatNumber(CType(clsExtended.IsDBNumberNull(.Rows(k)("TaxRateMain")), Object))
+                                        dgvDetail.Rows(iTemp).Cells("TaxRate").Value = clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Rows(k)("TaxRateMain")))
                                         dgvDetail.Rows(iTemp).Cells("AllowZero").Value = .Rows(k)("AllowZero")
                                     End If
                                 Next
@@ -899,7 +899,7 @@ Public Class clsInterco_TaxRate_Setup
                                         dr = dsPeriod.Tables(0).Select("Fin_Period_Code = '" & .Rows(iTemp)("Fin_Period_Code") & "'")
 
                                         If dr.Length > 0 Then
-                                            dr(0)("TaxRate") = clsExtend.gf_NumBoxFormatNumber(CType(clsExtended.IsDBNumberNull(.Rows(iTemp)("TaxRateDetail")), Object))
+                                            dr(0)("TaxRate") = clsExtend.gf_NumBoxFormatNumber(clsExtended.IsDBNumberNull(.Rows(iTemp)("TaxRateDetail")))
                                         End If
                                     Next
 
