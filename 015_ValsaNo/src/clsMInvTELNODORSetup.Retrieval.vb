@@ -419,11 +419,11 @@ Partial Public Class clsMInvTELNODORSetup
             End With
 
             ' The grids are recomputed only after every saved amount and brought-forward balance
-            ' is in place, so derived columns reflect the loaded figures. The meaning of the first
-            ' argument (0, 1, 2) is defined inside gf_DGVCompute.
-            gf_DGVCompute(0, 0, dgvTranx, dtblTranx, dgvSales, dtblSales, dgvCost, dtblCosts, dgvUnrealProf, dtblUnrealProf, dgvDTA, dtblDTA, cboTaxRateCategory, dgvDisp, dtblDisp)
-            gf_DGVCompute(1, 0, dgvTranx, dtblTranx, dgvSales, dtblSales, dgvCost, dtblCosts, dgvUnrealProf, dtblUnrealProf, dgvDTA, dtblDTA, cboTaxRateCategory, dgvDisp, dtblDisp)
-            gf_DGVCompute(2, 0, dgvTranx, dtblTranx, dgvSales, dtblSales, dgvCost, dtblCosts, dgvUnrealProf, dtblUnrealProf, dgvDTA, dtblDTA, cboTaxRateCategory, dgvDisp, dtblDisp)
+            ' is in place, so derived columns reflect the loaded figures. The first argument names the
+            ' grid, as enumDGVType numbers them.
+            gf_DGVCompute(enumDGVType.Tranx, 0, dgvTranx, dtblTranx, dgvSales, dtblSales, dgvCost, dtblCosts, dgvUnrealProf, dtblUnrealProf, dgvDTA, dtblDTA, cboTaxRateCategory, dgvDisp, dtblDisp)
+            gf_DGVCompute(enumDGVType.Sales, 0, dgvTranx, dtblTranx, dgvSales, dtblSales, dgvCost, dtblCosts, dgvUnrealProf, dtblUnrealProf, dgvDTA, dtblDTA, cboTaxRateCategory, dgvDisp, dtblDisp)
+            gf_DGVCompute(enumDGVType.Cost, 0, dgvTranx, dtblTranx, dgvSales, dtblSales, dgvCost, dtblCosts, dgvUnrealProf, dtblUnrealProf, dgvDTA, dtblDTA, cboTaxRateCategory, dgvDisp, dtblDisp)
 
             '============================================================================================
             'Get Currtent Period      
