@@ -35,7 +35,7 @@ Partial Public Class clsAutomationSOCIETemplate
             ' count as a duplicate.
             sSql = "SELECT * FROM Trx_SOCIE_Template_Main WITH (NOLOCK) WHERE GroupCode = " & GroupId & " AND "
 
-            If iType = 1 Then
+            If iType = SearchCodeDesc.SOCIETempCode Then
                 sSql = sSql & "SOCIE_Template_Code = '" & sValidatedTemp & "'"
             Else
                 sSql = sSql & "Description = '" & sValidatedTemp & "'"
