@@ -20,7 +20,7 @@ Partial Public Class clsAutomationAdvIntercoElimination
                     With .Tables(0)
                         If (.Rows.Count > 0) Then
                             Dim x As Integer
-                            Dim temp As String
+                            Dim sChar As String
                             Dim lboolValid As Boolean
                             For x = 0 To .Rows.Count - 1
                                 ' Reset for each row. Once a column block fails, every later block
@@ -52,8 +52,8 @@ Partial Public Class clsAutomationAdvIntercoElimination
                                             ' The non-empty check above is what gives Substring a
                                             ' character to read. Any exception here goes to the
                                             ' Catch and fails the whole import.
-                                            temp = .Rows(x).Item("Description").ToString.Substring(0, 1)
-                                            If (temp = " ") Then
+                                            sChar = .Rows(x).Item("Description").ToString.Substring(0, 1)
+                                            If (sChar = " ") Then
                                                 ps_ImportAdvIntercoEliminationExcelValidation_Error(tblErrorLog, "A", x + 1, 4, "Description", sOrWorksheetName)
                                                 pf_ImportAdvIntercoEliminationExcelValidation = False
                                                 lboolValid = False
@@ -63,8 +63,8 @@ Partial Public Class clsAutomationAdvIntercoElimination
                                             ' length 6, so Substring(5, 1) returns the trailing
                                             ' space and logs code 18. A leading space logs code 4
                                             ' instead.
-                                            temp = .Rows(x).Item("Description").ToString.Substring(.Rows(x).Item("Description").ToString.Length - 1, 1)
-                                            If (temp = " ") Then
+                                            sChar = .Rows(x).Item("Description").ToString.Substring(.Rows(x).Item("Description").ToString.Length - 1, 1)
+                                            If (sChar = " ") Then
                                                 ps_ImportAdvIntercoEliminationExcelValidation_Error(tblErrorLog, "A", x + 1, 18, "Description", sOrWorksheetName)
                                                 pf_ImportAdvIntercoEliminationExcelValidation = False
                                                 lboolValid = False
