@@ -352,7 +352,6 @@ Public Class clsMRJESetup
                                 dr("COA_LevelOne_Code") = sLevel1Code
                                 dr("Type") = sType
                                 dt.Rows.Add(dr)
-                                'Process issue no 00000417
                                 If bValid Then   'no bad data
                                     'statistics account cant selected specified opening balance
                                     If sLevel1Code > "50" Then
@@ -411,7 +410,6 @@ Public Class clsMRJESetup
                 End If
 
             End If
-            'process issue 00000178
             'RJE Transaction should at least handle a account
             'validate should have at least two account code
             If dt.Rows.Count < 2 Then

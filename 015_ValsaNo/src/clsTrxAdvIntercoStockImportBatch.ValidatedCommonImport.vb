@@ -168,7 +168,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                                     blnImport = False
                                 End If
 
-                                '#### 2 - Validate if Reference Entity matched with selected Reference Entity (except Issue 675) ###
+                                '#### 2 - Validate if Reference Entity matched with selected Reference Entity ###
                                 If blnImport = True Then
                                     ' Only a non-reference entity must equal the selected contra
                                     ' entity. Reference entities skip this check.

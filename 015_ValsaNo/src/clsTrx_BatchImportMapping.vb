@@ -936,7 +936,7 @@ Public Class clsTrx_BatchImportMapping
                                 strEntityShortDesceiption = CStr(arydasRows(0).Item("Short_Description"))
                                 clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strEntityShortDesceiption)
                                 strEntityShortDesceiption = strEntityShortDesceiption.ToLower.Replace("'", "''")
-                                '' Changes based on case 0001122 - Validate falsely.
+                                '' The short description matches only as a whole word of the file name.
                                 arydasRows = dtaFile.Select("FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " %' OR FileNameNoExtWithSpace = ' " & strEntityShortDesceiption & " ' OR FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " '")
                                 If arydasRows.Length > 0 Then
                                     .Rows(intRow).Cells("FileName").Value = arydasRows(0).Item("FileName")
@@ -959,7 +959,7 @@ Public Class clsTrx_BatchImportMapping
                                     strEntityShortDesceiption = CStr(arydasRows(0).Item("Short_Description"))
                                     clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strEntityShortDesceiption)
                                     strEntityShortDesceiption = strEntityShortDesceiption.ToLower.Replace("'", "''")
-                                    '' Changes based on case 0001122 - Validate falsely.
+                                    '' The short description matches only as a whole word of the file name.
                                     arydasRows = dtaFile.Select("FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " %' OR FileNameNoExtWithSpace = ' " & strEntityShortDesceiption & " ' OR FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " '")
                                     If arydasRows.Length > 0 Then
                                         .Rows(intRow).Cells("FileName").Value = arydasRows(0).Item("FileName")
