@@ -96,7 +96,7 @@ Partial Public Class clsAutomationCFTemplate
             ' rules, whatever the user's regional settings are.
             System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
 
-            sFileName = CType(txtDefaultLoc.Text.Trim, String)
+            sFileName = txtDefaultLoc.Text.Trim
             strMsgCode = ""
 
             ' Every Increment call below adds up to exactly this maximum: 5 after the sheet scan,
@@ -242,7 +242,7 @@ Partial Public Class clsAutomationCFTemplate
             'Excel Validation
 
             'Retrieve Excel (CF Template) Dataset
-            If pclsAutomationCOA.gf_ExcelConnection(sFileName, CType(sWs1 & "$", String), dtstExcelImportCFTempMain, iCFTemplateTotalRow, "F") = True Then
+            If pclsAutomationCOA.gf_ExcelConnection(sFileName, sWs1 & "$", dtstExcelImportCFTempMain, iCFTemplateTotalRow, "F") = True Then
                 ' Headers are checked only after a successful read. When the read itself fails,
                 ' this level shows no message and just returns False.
                 If gf_ValidateExcelCFTempColumnName(dtstExcelImportCFTempMain) = False Then
@@ -259,7 +259,7 @@ Partial Public Class clsAutomationCFTemplate
             End If
 
             'Retrieve Excel (Trans Header) Dataset
-            If pclsAutomationCOA.gf_ExcelConnection(sFileName, CType(sWs3 & "$", String), dtstExcelTransHeader, iMovementTotalRow, "I") = True Then
+            If pclsAutomationCOA.gf_ExcelConnection(sFileName, sWs3 & "$", dtstExcelTransHeader, iMovementTotalRow, "I") = True Then
                 ' The same header check serves the sheets read with sWs3 and sWs11. The flag is
                 ' True for the first and False for the second.
                 If gf_ValidateExcelTransHeaderColumnName(dtstExcelTransHeader, True) = False Then
@@ -275,7 +275,7 @@ Partial Public Class clsAutomationCFTemplate
             End If
 
             'Retrieve Excel (COA) Dataset
-            If pclsAutomationCOA.gf_ExcelConnection(sFileName, CType(sWs5 & "$", String), dtstExcelCOA, iTransferTotalRow, "G") = True Then
+            If pclsAutomationCOA.gf_ExcelConnection(sFileName, sWs5 & "$", dtstExcelCOA, iTransferTotalRow, "G") = True Then
                 ' This header check is shared with the sheet read next. Only the expected amount
                 ' heading differs: "(debit)/credit" here and "(income) / expenditure" there.
                 If gf_ValidateExcelCOAColumnName(dtstExcelCOA, "(debit)/credit") = False Then
@@ -291,7 +291,7 @@ Partial Public Class clsAutomationCFTemplate
             End If
 
             'Retrieve Excel (COA) Dataset
-            If pclsAutomationCOA.gf_ExcelConnection(sFileName, CType(sWs7 & "$", String), dtstExcelCOAClosing, iNonCashTotalRow, "G") = True Then
+            If pclsAutomationCOA.gf_ExcelConnection(sFileName, sWs7 & "$", dtstExcelCOAClosing, iNonCashTotalRow, "G") = True Then
                 If gf_ValidateExcelCOAColumnName(dtstExcelCOAClosing, "(income) / expenditure") = False Then
                     gclsError.gf_ErrorHandler("InvalidIncorrectFile", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error, False)
                     ProgressBar.Value = Nothing
@@ -305,7 +305,7 @@ Partial Public Class clsAutomationCFTemplate
             End If
 
             'Retrieve Excel (NCI Acq report mapping) Dataset
-            If pclsAutomationCOA.gf_ExcelConnection(sFileName, CType(sWs9 & "$", String), dtstExcelNCIAcqClosing, iNCIAcqTotalRow, "G") = True Then
+            If pclsAutomationCOA.gf_ExcelConnection(sFileName, sWs9 & "$", dtstExcelNCIAcqClosing, iNCIAcqTotalRow, "G") = True Then
                 If gf_ValidateExcelNCIAcqColumnName(dtstExcelNCIAcqClosing) = False Then
                     gclsError.gf_ErrorHandler("InvalidIncorrectFile", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error, False)
                     ProgressBar.Value = Nothing
@@ -319,7 +319,7 @@ Partial Public Class clsAutomationCFTemplate
             End If
 
             'Retrieve Excel (Trans Header) Dataset
-            If pclsAutomationCOA.gf_ExcelConnection(sFileName, CType(sWs11 & "$", String), dtstExcelTransHeaderClosing, iWorkCapitalTotalRow, "H") = True Then
+            If pclsAutomationCOA.gf_ExcelConnection(sFileName, sWs11 & "$", dtstExcelTransHeaderClosing, iWorkCapitalTotalRow, "H") = True Then
                 If gf_ValidateExcelTransHeaderColumnName(dtstExcelTransHeaderClosing, False) = False Then
                     gclsError.gf_ErrorHandler("InvalidIncorrectFile", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error, False)
                     ProgressBar.Value = Nothing

@@ -115,7 +115,7 @@ Partial Public Class clsBatchCashFlowExtra
                                             '= Pass as Array of String
                                             Dim strvalue As String
                                             strvalue = CStr(lDataTable.Rows(i).Item("Rate"))
-                                            lIsValueVbString = Split(Trim(CStr(lDataTable.Rows(i).Item("Rate"))), CType(".", String))
+                                            lIsValueVbString = Split(Trim(CStr(lDataTable.Rows(i).Item("Rate"))), ".")
                                             Dim IsIntOverWrite As Boolean = False
                                             If lIsValueVbString.Length > 0 Then
                                                 'Validate Integral Part length not > 13
@@ -174,7 +174,7 @@ Partial Public Class clsBatchCashFlowExtra
                                             '= Pass as Array of String
                                             Dim strvalue As String
                                             strvalue = CStr(lDataTable.Rows(i).Item("EquityRate"))
-                                            lIsValueVbString = Split(Trim(CStr(lDataTable.Rows(i).Item("EquityRate"))), CType(".", String))
+                                            lIsValueVbString = Split(Trim(CStr(lDataTable.Rows(i).Item("EquityRate"))), ".")
                                             Dim IsIntOverWrite As Boolean = False
                                             If lIsValueVbString.Length > 0 Then
                                                 'Validate Integral Part length not > 13

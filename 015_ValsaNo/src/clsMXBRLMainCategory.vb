@@ -305,9 +305,9 @@ Public Class clsMXBRLMainCategory
 
                 ' Code is checked for duplicates before description, both within the chosen set
                 ' only.
-                If gf_Validate(ErrorProvider, CType(0, Integer), txtCode, sFinXBRLSetCode, sFinCode) = False Then
+                If gf_Validate(ErrorProvider, 0, txtCode, sFinXBRLSetCode, sFinCode) = False Then
                     Return False
-                ElseIf gf_Validate(ErrorProvider, CType(1, Integer), txtDescription, sFinXBRLSetCode, sFinCode) = False Then
+                ElseIf gf_Validate(ErrorProvider, 1, txtDescription, sFinXBRLSetCode, sFinCode) = False Then
                     Return False
                 End If
 
