@@ -193,7 +193,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                                                                                        objSellingAutoRows(iLenght).Item("SubGroupCode"))
                             ' After this step the row holds the movement since the previous YTD
                             ' figure. A merged 15 with 10 recorded before gives 5.
-                            Dim dQuantity As Double = IsDBNumberNull(objSellingAutoRows(iLenght).Item("Quantity")) - CDbl(dPreviousQuantity)
+                            Dim dQuantity As Double = IsDBNumberNull(objSellingAutoRows(iLenght).Item("Quantity")) - dPreviousQuantity
                             ' The digit count False becomes 0, so the result is rounded to a whole
                             ' number. It comes back as a formatted string and is converted back to
                             ' Double under the current culture. The same applies to Value and
@@ -230,7 +230,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                                                                                        objPurchaseAutoRows(iLenght).Item("Fin_Adv_StockCode"), objPurchaseAutoRows(iLenght).Item("Price"), _
                                                                                        objPurchaseAutoRows(iLenght).Item("Fin_Dealing_Entity_Code"), objPurchaseAutoRows(iLenght).Item("DealIsReference"), _
                                                                                        objPurchaseAutoRows(iLenght).Item("SubGroupCode"))
-                            Dim dQuantity As Double = IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Quantity")) - CDbl(dPreviousQuantity)
+                            Dim dQuantity As Double = IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Quantity")) - dPreviousQuantity
                             dQuantity = FormatNumber(dQuantity, False)
                             objPurchaseAutoRows(iLenght).Item("Quantity") = dQuantity
 
