@@ -17,7 +17,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                                         ByRef sFin_Period_Code As String) As Boolean
         Try
             Dim bHasInitialize As Boolean
-            Dim iLenght, iRows As Integer
+            Dim iIndex, iRows As Integer
             Dim objSellingManualRows(), objSellingAutoRows() As DataRow
             Dim objNewRow, objSellingYTDRows() As DataRow
             Dim objPurchaseManualRows(), objPurchaseAutoRows() As DataRow
@@ -33,23 +33,23 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                     ' below.
                     objSellingManualRows = .Select("ManualValue = 'Yes' OR ManualRate = 'Yes'")
                     If objSellingManualRows.Length > 0 Then
-                        For iLenght = 0 To objSellingManualRows.Length - 1
+                        For iIndex = 0 To objSellingManualRows.Length - 1
                             objNewRow = dtblAdvIntercoImportSeliingYTD.NewRow
-                            objNewRow.Item("EntityCode") = objSellingManualRows(iLenght).Item("EntityCode")
-                            objNewRow.Item("Entity") = objSellingManualRows(iLenght).Item("Entity")
-                            objNewRow.Item("IsReference") = objSellingManualRows(iLenght).Item("IsReference")
-                            objNewRow.Item("SubGroupCode") = objSellingManualRows(iLenght).Item("SubGroupCode")
-                            objNewRow.Item("Fin_Adv_StockCode") = objSellingManualRows(iLenght).Item("Fin_Adv_StockCode")
-                            objNewRow.Item("Fin_Dealing_Entity_Code") = objSellingManualRows(iLenght).Item("Fin_Dealing_Entity_Code")
-                            objNewRow.Item("DealIsReference") = objSellingManualRows(iLenght).Item("DealIsReference")
-                            objNewRow.Item("Quantity") = IsDBNumberNull(objSellingManualRows(iLenght).Item("Quantity"))
-                            objNewRow.Item("Price") = IsDBNumberNull(objSellingManualRows(iLenght).Item("Price"))
-                            objNewRow.Item("Value") = IsDBNumberNull(objSellingManualRows(iLenght).Item("Value"))
-                            objNewRow.Item("ManualValue") = objSellingManualRows(iLenght).Item("ManualValue")
-                            objNewRow.Item("CurrencyMethod") = objSellingManualRows(iLenght).Item("CurrencyMethod")
-                            objNewRow.Item("Rate") = IsDBNumberNull(objSellingManualRows(iLenght).Item("Rate"))
-                            objNewRow.Item("ManualRate") = objSellingManualRows(iLenght).Item("ManualRate")
-                            objNewRow.Item("LocalValue") = IsDBNumberNull(objSellingManualRows(iLenght).Item("LocalValue"))
+                            objNewRow.Item("EntityCode") = objSellingManualRows(iIndex).Item("EntityCode")
+                            objNewRow.Item("Entity") = objSellingManualRows(iIndex).Item("Entity")
+                            objNewRow.Item("IsReference") = objSellingManualRows(iIndex).Item("IsReference")
+                            objNewRow.Item("SubGroupCode") = objSellingManualRows(iIndex).Item("SubGroupCode")
+                            objNewRow.Item("Fin_Adv_StockCode") = objSellingManualRows(iIndex).Item("Fin_Adv_StockCode")
+                            objNewRow.Item("Fin_Dealing_Entity_Code") = objSellingManualRows(iIndex).Item("Fin_Dealing_Entity_Code")
+                            objNewRow.Item("DealIsReference") = objSellingManualRows(iIndex).Item("DealIsReference")
+                            objNewRow.Item("Quantity") = IsDBNumberNull(objSellingManualRows(iIndex).Item("Quantity"))
+                            objNewRow.Item("Price") = IsDBNumberNull(objSellingManualRows(iIndex).Item("Price"))
+                            objNewRow.Item("Value") = IsDBNumberNull(objSellingManualRows(iIndex).Item("Value"))
+                            objNewRow.Item("ManualValue") = objSellingManualRows(iIndex).Item("ManualValue")
+                            objNewRow.Item("CurrencyMethod") = objSellingManualRows(iIndex).Item("CurrencyMethod")
+                            objNewRow.Item("Rate") = IsDBNumberNull(objSellingManualRows(iIndex).Item("Rate"))
+                            objNewRow.Item("ManualRate") = objSellingManualRows(iIndex).Item("ManualRate")
+                            objNewRow.Item("LocalValue") = IsDBNumberNull(objSellingManualRows(iIndex).Item("LocalValue"))
                             dtblAdvIntercoImportSeliingYTD.Rows.Add(objNewRow)
                         Next
                     End If
@@ -59,39 +59,39 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                     ' is gone once the import table is cleared further down.
                     objSellingAutoRows = .Select("ManualValue = 'No' AND ManualRate = 'No'")
                     If objSellingAutoRows.Length > 0 Then
-                        For iLenght = 0 To objSellingAutoRows.Length - 1
+                        For iIndex = 0 To objSellingAutoRows.Length - 1
                             ' The key leaves out Entity and Rate, so rows that differ only in
                             ' those merge and keep the first row's values. ManualValue and
                             ' ManualRate are part of the key with 'No', so the manual rows added
                             ' above never match. Rows already in the YTD table before this call
                             ' are matched too, because the table is not cleared here.
-                            objSellingYTDRows = dtblAdvIntercoImportSeliingYTD.Select("EntityCode = '" & objSellingAutoRows(iLenght).Item("EntityCode") & "' AND " _
-                                                                                      & "IsReference = '" & objSellingAutoRows(iLenght).Item("IsReference") & "' AND " _
-                                                                                      & "SubGroupCode = '" & objSellingAutoRows(iLenght).Item("SubGroupCode") & "' AND " _
-                                                                                      & "Fin_Adv_StockCode = '" & objSellingAutoRows(iLenght).Item("Fin_Adv_StockCode") & "' AND " _
-                                                                                      & "Fin_Dealing_Entity_Code = '" & objSellingAutoRows(iLenght).Item("Fin_Dealing_Entity_Code") & "' AND " _
-                                                                                      & "DealIsReference = '" & objSellingAutoRows(iLenght).Item("DealIsReference") & "' AND " _
-                                                                                      & "Price = '" & IsDBNumberNull(objSellingAutoRows(iLenght).Item("Price")) & "' AND " _
-                                                                                      & "ManualValue = '" & objSellingAutoRows(iLenght).Item("ManualValue") & "' AND " _
-                                                                                      & "CurrencyMethod = '" & objSellingAutoRows(iLenght).Item("CurrencyMethod") & "' AND " _
-                                                                                      & "ManualRate = '" & objSellingAutoRows(iLenght).Item("ManualRate") & "'")
+                            objSellingYTDRows = dtblAdvIntercoImportSeliingYTD.Select("EntityCode = '" & objSellingAutoRows(iIndex).Item("EntityCode") & "' AND " _
+                                                                                      & "IsReference = '" & objSellingAutoRows(iIndex).Item("IsReference") & "' AND " _
+                                                                                      & "SubGroupCode = '" & objSellingAutoRows(iIndex).Item("SubGroupCode") & "' AND " _
+                                                                                      & "Fin_Adv_StockCode = '" & objSellingAutoRows(iIndex).Item("Fin_Adv_StockCode") & "' AND " _
+                                                                                      & "Fin_Dealing_Entity_Code = '" & objSellingAutoRows(iIndex).Item("Fin_Dealing_Entity_Code") & "' AND " _
+                                                                                      & "DealIsReference = '" & objSellingAutoRows(iIndex).Item("DealIsReference") & "' AND " _
+                                                                                      & "Price = '" & IsDBNumberNull(objSellingAutoRows(iIndex).Item("Price")) & "' AND " _
+                                                                                      & "ManualValue = '" & objSellingAutoRows(iIndex).Item("ManualValue") & "' AND " _
+                                                                                      & "CurrencyMethod = '" & objSellingAutoRows(iIndex).Item("CurrencyMethod") & "' AND " _
+                                                                                      & "ManualRate = '" & objSellingAutoRows(iIndex).Item("ManualRate") & "'")
                             If objSellingYTDRows.Length = 0 Then
                                 objNewRow = dtblAdvIntercoImportSeliingYTD.NewRow
-                                objNewRow.Item("EntityCode") = objSellingAutoRows(iLenght).Item("EntityCode")
-                                objNewRow.Item("Entity") = objSellingAutoRows(iLenght).Item("Entity")
-                                objNewRow.Item("IsReference") = objSellingAutoRows(iLenght).Item("IsReference")
-                                objNewRow.Item("SubGroupCode") = objSellingAutoRows(iLenght).Item("SubGroupCode")
-                                objNewRow.Item("Fin_Adv_StockCode") = objSellingAutoRows(iLenght).Item("Fin_Adv_StockCode")
-                                objNewRow.Item("Fin_Dealing_Entity_Code") = objSellingAutoRows(iLenght).Item("Fin_Dealing_Entity_Code")
-                                objNewRow.Item("DealIsReference") = objSellingAutoRows(iLenght).Item("DealIsReference")
-                                objNewRow.Item("Quantity") = IsDBNumberNull(objSellingAutoRows(iLenght).Item("Quantity"))
-                                objNewRow.Item("Price") = IsDBNumberNull(objSellingAutoRows(iLenght).Item("Price"))
-                                objNewRow.Item("Value") = IsDBNumberNull(objSellingAutoRows(iLenght).Item("Value"))
+                                objNewRow.Item("EntityCode") = objSellingAutoRows(iIndex).Item("EntityCode")
+                                objNewRow.Item("Entity") = objSellingAutoRows(iIndex).Item("Entity")
+                                objNewRow.Item("IsReference") = objSellingAutoRows(iIndex).Item("IsReference")
+                                objNewRow.Item("SubGroupCode") = objSellingAutoRows(iIndex).Item("SubGroupCode")
+                                objNewRow.Item("Fin_Adv_StockCode") = objSellingAutoRows(iIndex).Item("Fin_Adv_StockCode")
+                                objNewRow.Item("Fin_Dealing_Entity_Code") = objSellingAutoRows(iIndex).Item("Fin_Dealing_Entity_Code")
+                                objNewRow.Item("DealIsReference") = objSellingAutoRows(iIndex).Item("DealIsReference")
+                                objNewRow.Item("Quantity") = IsDBNumberNull(objSellingAutoRows(iIndex).Item("Quantity"))
+                                objNewRow.Item("Price") = IsDBNumberNull(objSellingAutoRows(iIndex).Item("Price"))
+                                objNewRow.Item("Value") = IsDBNumberNull(objSellingAutoRows(iIndex).Item("Value"))
 
-                                objNewRow.Item("ManualValue") = objSellingAutoRows(iLenght).Item("ManualValue")
-                                objNewRow.Item("CurrencyMethod") = objSellingAutoRows(iLenght).Item("CurrencyMethod")
-                                objNewRow.Item("Rate") = IsDBNumberNull(objSellingAutoRows(iLenght).Item("Rate"))
-                                objNewRow.Item("ManualRate") = objSellingAutoRows(iLenght).Item("ManualRate")
+                                objNewRow.Item("ManualValue") = objSellingAutoRows(iIndex).Item("ManualValue")
+                                objNewRow.Item("CurrencyMethod") = objSellingAutoRows(iIndex).Item("CurrencyMethod")
+                                objNewRow.Item("Rate") = IsDBNumberNull(objSellingAutoRows(iIndex).Item("Rate"))
+                                objNewRow.Item("ManualRate") = objSellingAutoRows(iIndex).Item("ManualRate")
                                 ' LocalValue is left unset for automatic rows. It is computed
                                 ' after the previous YTD quantity has been taken off.
                                 dtblAdvIntercoImportSeliingYTD.Rows.Add(objNewRow)
@@ -99,8 +99,8 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                                 ' Matching rows add up. For example, rows with quantity 10 and 5
                                 ' at the same price give one YTD row with quantity 15, and their
                                 ' values are summed.
-                                objSellingYTDRows(0).Item("Quantity") = IsDBNumberNull(objSellingYTDRows(0).Item("Quantity")) + IsDBNumberNull(objSellingAutoRows(iLenght).Item("Quantity"))
-                                objSellingYTDRows(0).Item("Value") = IsDBNumberNull(objSellingYTDRows(0).Item("Value")) + IsDBNumberNull(objSellingAutoRows(iLenght).Item("Value"))
+                                objSellingYTDRows(0).Item("Quantity") = IsDBNumberNull(objSellingYTDRows(0).Item("Quantity")) + IsDBNumberNull(objSellingAutoRows(iIndex).Item("Quantity"))
+                                objSellingYTDRows(0).Item("Value") = IsDBNumberNull(objSellingYTDRows(0).Item("Value")) + IsDBNumberNull(objSellingAutoRows(iIndex).Item("Value"))
                             End If
                         Next
                     End If
@@ -112,63 +112,63 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                 If .Rows.Count > 0 Then
                     objPurchaseManualRows = .Select("ManualValue = 'Yes' OR ManualRate = 'Yes'")
                     If objPurchaseManualRows.Length > 0 Then
-                        For iLenght = 0 To objPurchaseManualRows.Length - 1
+                        For iIndex = 0 To objPurchaseManualRows.Length - 1
                             objNewRow = dtblAdvIntercoImportPurchaseYTD.NewRow
-                            objNewRow.Item("EntityCode") = objPurchaseManualRows(iLenght).Item("EntityCode")
-                            objNewRow.Item("Entity") = objPurchaseManualRows(iLenght).Item("Entity")
-                            objNewRow.Item("IsReference") = objPurchaseManualRows(iLenght).Item("IsReference")
-                            objNewRow.Item("SubGroupCode") = objPurchaseManualRows(iLenght).Item("SubGroupCode")
-                            objNewRow.Item("Fin_Adv_StockCode") = objPurchaseManualRows(iLenght).Item("Fin_Adv_StockCode")
-                            objNewRow.Item("Fin_Dealing_Entity_Code") = objPurchaseManualRows(iLenght).Item("Fin_Dealing_Entity_Code")
-                            objNewRow.Item("DealIsReference") = objPurchaseManualRows(iLenght).Item("DealIsReference")
-                            objNewRow.Item("Quantity") = IsDBNumberNull(objPurchaseManualRows(iLenght).Item("Quantity"))
-                            objNewRow.Item("Price") = IsDBNumberNull(objPurchaseManualRows(iLenght).Item("Price"))
-                            objNewRow.Item("Value") = IsDBNumberNull(objPurchaseManualRows(iLenght).Item("Value"))
-                            objNewRow.Item("ManualValue") = objPurchaseManualRows(iLenght).Item("ManualValue")
-                            objNewRow.Item("CurrencyMethod") = objPurchaseManualRows(iLenght).Item("CurrencyMethod")
-                            objNewRow.Item("Rate") = IsDBNumberNull(objPurchaseManualRows(iLenght).Item("Rate"))
-                            objNewRow.Item("ManualRate") = objPurchaseManualRows(iLenght).Item("ManualRate")
-                            objNewRow.Item("LocalValue") = IsDBNumberNull(objPurchaseManualRows(iLenght).Item("LocalValue"))
+                            objNewRow.Item("EntityCode") = objPurchaseManualRows(iIndex).Item("EntityCode")
+                            objNewRow.Item("Entity") = objPurchaseManualRows(iIndex).Item("Entity")
+                            objNewRow.Item("IsReference") = objPurchaseManualRows(iIndex).Item("IsReference")
+                            objNewRow.Item("SubGroupCode") = objPurchaseManualRows(iIndex).Item("SubGroupCode")
+                            objNewRow.Item("Fin_Adv_StockCode") = objPurchaseManualRows(iIndex).Item("Fin_Adv_StockCode")
+                            objNewRow.Item("Fin_Dealing_Entity_Code") = objPurchaseManualRows(iIndex).Item("Fin_Dealing_Entity_Code")
+                            objNewRow.Item("DealIsReference") = objPurchaseManualRows(iIndex).Item("DealIsReference")
+                            objNewRow.Item("Quantity") = IsDBNumberNull(objPurchaseManualRows(iIndex).Item("Quantity"))
+                            objNewRow.Item("Price") = IsDBNumberNull(objPurchaseManualRows(iIndex).Item("Price"))
+                            objNewRow.Item("Value") = IsDBNumberNull(objPurchaseManualRows(iIndex).Item("Value"))
+                            objNewRow.Item("ManualValue") = objPurchaseManualRows(iIndex).Item("ManualValue")
+                            objNewRow.Item("CurrencyMethod") = objPurchaseManualRows(iIndex).Item("CurrencyMethod")
+                            objNewRow.Item("Rate") = IsDBNumberNull(objPurchaseManualRows(iIndex).Item("Rate"))
+                            objNewRow.Item("ManualRate") = objPurchaseManualRows(iIndex).Item("ManualRate")
+                            objNewRow.Item("LocalValue") = IsDBNumberNull(objPurchaseManualRows(iIndex).Item("LocalValue"))
                             dtblAdvIntercoImportPurchaseYTD.Rows.Add(objNewRow)
                         Next
                     End If
 
                     objPurchaseAutoRows = .Select("ManualValue = 'No' AND ManualRate = 'No'")
                     If objPurchaseAutoRows.Length > 0 Then
-                        For iLenght = 0 To objPurchaseAutoRows.Length - 1
+                        For iIndex = 0 To objPurchaseAutoRows.Length - 1
                             ' This is the same merge as for selling; objSellingYTDRows is reused
                             ' to hold the purchase match.
-                            objSellingYTDRows = dtblAdvIntercoImportPurchaseYTD.Select("EntityCode = '" & objPurchaseAutoRows(iLenght).Item("EntityCode") & "' AND " _
-                                                                                       & "IsReference = '" & objPurchaseAutoRows(iLenght).Item("IsReference") & "' AND " _
-                                                                                       & "SubGroupCode = '" & objPurchaseAutoRows(iLenght).Item("SubGroupCode") & "' AND " _
-                                                                                       & "Fin_Adv_StockCode = '" & objPurchaseAutoRows(iLenght).Item("Fin_Adv_StockCode") & "' AND " _
-                                                                                       & "Fin_Dealing_Entity_Code = '" & objPurchaseAutoRows(iLenght).Item("Fin_Dealing_Entity_Code") & "' AND " _
-                                                                                       & "DealIsReference = '" & objPurchaseAutoRows(iLenght).Item("DealIsReference") & "' AND " _
-                                                                                       & "Price = '" & IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Price")) & "' AND " _
-                                                                                       & "ManualValue = '" & objPurchaseAutoRows(iLenght).Item("ManualValue") & "' AND " _
-                                                                                       & "CurrencyMethod = '" & objPurchaseAutoRows(iLenght).Item("CurrencyMethod") & "' AND " _
-                                                                                       & "ManualRate = '" & objPurchaseAutoRows(iLenght).Item("ManualRate") & "'")
+                            objSellingYTDRows = dtblAdvIntercoImportPurchaseYTD.Select("EntityCode = '" & objPurchaseAutoRows(iIndex).Item("EntityCode") & "' AND " _
+                                                                                       & "IsReference = '" & objPurchaseAutoRows(iIndex).Item("IsReference") & "' AND " _
+                                                                                       & "SubGroupCode = '" & objPurchaseAutoRows(iIndex).Item("SubGroupCode") & "' AND " _
+                                                                                       & "Fin_Adv_StockCode = '" & objPurchaseAutoRows(iIndex).Item("Fin_Adv_StockCode") & "' AND " _
+                                                                                       & "Fin_Dealing_Entity_Code = '" & objPurchaseAutoRows(iIndex).Item("Fin_Dealing_Entity_Code") & "' AND " _
+                                                                                       & "DealIsReference = '" & objPurchaseAutoRows(iIndex).Item("DealIsReference") & "' AND " _
+                                                                                       & "Price = '" & IsDBNumberNull(objPurchaseAutoRows(iIndex).Item("Price")) & "' AND " _
+                                                                                       & "ManualValue = '" & objPurchaseAutoRows(iIndex).Item("ManualValue") & "' AND " _
+                                                                                       & "CurrencyMethod = '" & objPurchaseAutoRows(iIndex).Item("CurrencyMethod") & "' AND " _
+                                                                                       & "ManualRate = '" & objPurchaseAutoRows(iIndex).Item("ManualRate") & "'")
                             If objSellingYTDRows.Length = 0 Then
                                 objNewRow = dtblAdvIntercoImportPurchaseYTD.NewRow
-                                objNewRow.Item("EntityCode") = objPurchaseAutoRows(iLenght).Item("EntityCode")
-                                objNewRow.Item("Entity") = objPurchaseAutoRows(iLenght).Item("Entity")
-                                objNewRow.Item("IsReference") = objPurchaseAutoRows(iLenght).Item("IsReference")
-                                objNewRow.Item("SubGroupCode") = objPurchaseAutoRows(iLenght).Item("SubGroupCode")
-                                objNewRow.Item("Fin_Adv_StockCode") = objPurchaseAutoRows(iLenght).Item("Fin_Adv_StockCode")
-                                objNewRow.Item("Fin_Dealing_Entity_Code") = objPurchaseAutoRows(iLenght).Item("Fin_Dealing_Entity_Code")
-                                objNewRow.Item("DealIsReference") = objPurchaseAutoRows(iLenght).Item("DealIsReference")
-                                objNewRow.Item("Quantity") = IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Quantity"))
-                                objNewRow.Item("Price") = IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Price"))
-                                objNewRow.Item("Value") = IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Value"))
+                                objNewRow.Item("EntityCode") = objPurchaseAutoRows(iIndex).Item("EntityCode")
+                                objNewRow.Item("Entity") = objPurchaseAutoRows(iIndex).Item("Entity")
+                                objNewRow.Item("IsReference") = objPurchaseAutoRows(iIndex).Item("IsReference")
+                                objNewRow.Item("SubGroupCode") = objPurchaseAutoRows(iIndex).Item("SubGroupCode")
+                                objNewRow.Item("Fin_Adv_StockCode") = objPurchaseAutoRows(iIndex).Item("Fin_Adv_StockCode")
+                                objNewRow.Item("Fin_Dealing_Entity_Code") = objPurchaseAutoRows(iIndex).Item("Fin_Dealing_Entity_Code")
+                                objNewRow.Item("DealIsReference") = objPurchaseAutoRows(iIndex).Item("DealIsReference")
+                                objNewRow.Item("Quantity") = IsDBNumberNull(objPurchaseAutoRows(iIndex).Item("Quantity"))
+                                objNewRow.Item("Price") = IsDBNumberNull(objPurchaseAutoRows(iIndex).Item("Price"))
+                                objNewRow.Item("Value") = IsDBNumberNull(objPurchaseAutoRows(iIndex).Item("Value"))
 
-                                objNewRow.Item("ManualValue") = objPurchaseAutoRows(iLenght).Item("ManualValue")
-                                objNewRow.Item("CurrencyMethod") = objPurchaseAutoRows(iLenght).Item("CurrencyMethod")
-                                objNewRow.Item("Rate") = IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Rate"))
-                                objNewRow.Item("ManualRate") = objPurchaseAutoRows(iLenght).Item("ManualRate")
+                                objNewRow.Item("ManualValue") = objPurchaseAutoRows(iIndex).Item("ManualValue")
+                                objNewRow.Item("CurrencyMethod") = objPurchaseAutoRows(iIndex).Item("CurrencyMethod")
+                                objNewRow.Item("Rate") = IsDBNumberNull(objPurchaseAutoRows(iIndex).Item("Rate"))
+                                objNewRow.Item("ManualRate") = objPurchaseAutoRows(iIndex).Item("ManualRate")
                                 dtblAdvIntercoImportPurchaseYTD.Rows.Add(objNewRow)
                             Else
-                                objSellingYTDRows(0).Item("Quantity") = IsDBNumberNull(objSellingYTDRows(0).Item("Quantity")) + IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Quantity"))
-                                objSellingYTDRows(0).Item("Value") = IsDBNumberNull(objSellingYTDRows(0).Item("Value")) + IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Value"))
+                                objSellingYTDRows(0).Item("Quantity") = IsDBNumberNull(objSellingYTDRows(0).Item("Quantity")) + IsDBNumberNull(objPurchaseAutoRows(iIndex).Item("Quantity"))
+                                objSellingYTDRows(0).Item("Value") = IsDBNumberNull(objSellingYTDRows(0).Item("Value")) + IsDBNumberNull(objPurchaseAutoRows(iIndex).Item("Value"))
                             End If
                         Next
                     End If
@@ -181,38 +181,38 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                     ' imported with.
                     objSellingAutoRows = dtblAdvIntercoImportSeliingYTD.Select("ManualValue = 'No' AND ManualRate = 'No'")
                     If objSellingAutoRows.Length > 0 Then
-                    For iLenght = 0 To objSellingAutoRows.Length - 1
+                    For iIndex = 0 To objSellingAutoRows.Length - 1
                         ' Not applies to the whole comparison, so rows whose merged quantity is
                         ' zero are skipped. They keep their summed Value, and no LocalValue is set
                         ' for them here.
-                        If Not IsDBNumberNull(objSellingAutoRows(iLenght).Item("Quantity")) = 0 Then
+                        If Not IsDBNumberNull(objSellingAutoRows(iIndex).Item("Quantity")) = 0 Then
                             ' True asks for the selling history; the purchase loop passes False.
-                            Dim dPreviousQuantity As Double = gf_RetrievePreviousYTD(True, objSellingAutoRows(iLenght).Item("EntityCode"), objSellingAutoRows(iLenght).Item("IsReference"), sFin_Period_Code, _
-                                                                                       objSellingAutoRows(iLenght).Item("Fin_Adv_StockCode"), objSellingAutoRows(iLenght).Item("Price"), _
-                                                                                       objSellingAutoRows(iLenght).Item("Fin_Dealing_Entity_Code"), objSellingAutoRows(iLenght).Item("DealIsReference"), _
-                                                                                       objSellingAutoRows(iLenght).Item("SubGroupCode"))
+                            Dim dPreviousQuantity As Double = gf_RetrievePreviousYTD(True, objSellingAutoRows(iIndex).Item("EntityCode"), objSellingAutoRows(iIndex).Item("IsReference"), sFin_Period_Code, _
+                                                                                       objSellingAutoRows(iIndex).Item("Fin_Adv_StockCode"), objSellingAutoRows(iIndex).Item("Price"), _
+                                                                                       objSellingAutoRows(iIndex).Item("Fin_Dealing_Entity_Code"), objSellingAutoRows(iIndex).Item("DealIsReference"), _
+                                                                                       objSellingAutoRows(iIndex).Item("SubGroupCode"))
                             ' After this step the row holds the movement since the previous YTD
                             ' figure. A merged 15 with 10 recorded before gives 5.
-                            Dim dQuantity As Double = IsDBNumberNull(objSellingAutoRows(iLenght).Item("Quantity")) - dPreviousQuantity
+                            Dim dQuantity As Double = IsDBNumberNull(objSellingAutoRows(iIndex).Item("Quantity")) - dPreviousQuantity
                             ' The digit count False becomes 0, so the result is rounded to a whole
                             ' number. It comes back as a formatted string and is converted back to
                             ' Double under the current culture. The same applies to Value and
                             ' LocalValue below.
                             dQuantity = FormatNumber(dQuantity, False)
-                            objSellingAutoRows(iLenght).Item("Quantity") = dQuantity
+                            objSellingAutoRows(iIndex).Item("Quantity") = dQuantity
 
                             ' This must run after the quantity is stored, because Value is read
                             ' from the new quantity: 5 at price 4 gives 20. The Value summed
                             ' during the merge is discarded.
-                            Dim dValue As Double = IsDBNumberNull(objSellingAutoRows(iLenght).Item("Quantity")) * IsDBNumberNull(objSellingAutoRows(iLenght).Item("Price"))
+                            Dim dValue As Double = IsDBNumberNull(objSellingAutoRows(iIndex).Item("Quantity")) * IsDBNumberNull(objSellingAutoRows(iIndex).Item("Price"))
                             dValue = FormatNumber(dValue, False)
-                            objSellingAutoRows(iLenght).Item("Value") = dValue
+                            objSellingAutoRows(iIndex).Item("Value") = dValue
 
                             ' This uses the Value just stored: 20 at rate 1.5 gives a LocalValue
                             ' of 30. The Rate is the one carried from the first merged row.
-                            Dim dLocalValue As Double = IsDBNumberNull(objSellingAutoRows(iLenght).Item("Value")) * IsDBNumberNull(objSellingAutoRows(iLenght).Item("Rate"))
+                            Dim dLocalValue As Double = IsDBNumberNull(objSellingAutoRows(iIndex).Item("Value")) * IsDBNumberNull(objSellingAutoRows(iIndex).Item("Rate"))
                             dLocalValue = FormatNumber(dLocalValue, False)
-                            objSellingAutoRows(iLenght).Item("LocalValue") = dLocalValue
+                            objSellingAutoRows(iIndex).Item("LocalValue") = dLocalValue
                         End If
                     Next
                     End If
@@ -222,25 +222,25 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
             If dtblAdvIntercoImportPurchaseYTD.Rows.Count > 0 Then
                 objPurchaseAutoRows = dtblAdvIntercoImportPurchaseYTD.Select("ManualValue = 'No' AND ManualRate = 'No'")
                 If objPurchaseAutoRows.Length > 0 Then
-                    For iLenght = 0 To objPurchaseAutoRows.Length - 1
-                        If Not IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Quantity")) = 0 Then
+                    For iIndex = 0 To objPurchaseAutoRows.Length - 1
+                        If Not IsDBNumberNull(objPurchaseAutoRows(iIndex).Item("Quantity")) = 0 Then
                             ' False selects the purchase history; the remaining steps match
                             ' selling.
-                            Dim dPreviousQuantity As Double = gf_RetrievePreviousYTD(False, objPurchaseAutoRows(iLenght).Item("EntityCode"), objPurchaseAutoRows(iLenght).Item("IsReference"), sFin_Period_Code, _
-                                                                                       objPurchaseAutoRows(iLenght).Item("Fin_Adv_StockCode"), objPurchaseAutoRows(iLenght).Item("Price"), _
-                                                                                       objPurchaseAutoRows(iLenght).Item("Fin_Dealing_Entity_Code"), objPurchaseAutoRows(iLenght).Item("DealIsReference"), _
-                                                                                       objPurchaseAutoRows(iLenght).Item("SubGroupCode"))
-                            Dim dQuantity As Double = IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Quantity")) - dPreviousQuantity
+                            Dim dPreviousQuantity As Double = gf_RetrievePreviousYTD(False, objPurchaseAutoRows(iIndex).Item("EntityCode"), objPurchaseAutoRows(iIndex).Item("IsReference"), sFin_Period_Code, _
+                                                                                       objPurchaseAutoRows(iIndex).Item("Fin_Adv_StockCode"), objPurchaseAutoRows(iIndex).Item("Price"), _
+                                                                                       objPurchaseAutoRows(iIndex).Item("Fin_Dealing_Entity_Code"), objPurchaseAutoRows(iIndex).Item("DealIsReference"), _
+                                                                                       objPurchaseAutoRows(iIndex).Item("SubGroupCode"))
+                            Dim dQuantity As Double = IsDBNumberNull(objPurchaseAutoRows(iIndex).Item("Quantity")) - dPreviousQuantity
                             dQuantity = FormatNumber(dQuantity, False)
-                            objPurchaseAutoRows(iLenght).Item("Quantity") = dQuantity
+                            objPurchaseAutoRows(iIndex).Item("Quantity") = dQuantity
 
-                            Dim dValue As Double = IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Quantity")) * IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Price"))
+                            Dim dValue As Double = IsDBNumberNull(objPurchaseAutoRows(iIndex).Item("Quantity")) * IsDBNumberNull(objPurchaseAutoRows(iIndex).Item("Price"))
                             dValue = FormatNumber(dValue, False)
-                            objPurchaseAutoRows(iLenght).Item("Value") = dValue
+                            objPurchaseAutoRows(iIndex).Item("Value") = dValue
 
-                            Dim dLocalValue As Double = IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Value")) * IsDBNumberNull(objPurchaseAutoRows(iLenght).Item("Rate"))
+                            Dim dLocalValue As Double = IsDBNumberNull(objPurchaseAutoRows(iIndex).Item("Value")) * IsDBNumberNull(objPurchaseAutoRows(iIndex).Item("Rate"))
                             dLocalValue = FormatNumber(dLocalValue, False)
-                            objPurchaseAutoRows(iLenght).Item("LocalValue") = dLocalValue
+                            objPurchaseAutoRows(iIndex).Item("LocalValue") = dLocalValue
                         End If
                     Next
                 End If
