@@ -64,7 +64,7 @@ Public Class clsTrxAdvIntercoStockEntry
                                     ByRef cboImmediateHolding As DrateTix.FMerge_LookUp) As Boolean
         Try
             Dim strQuery As String
-            Dim dtbell As DataTable
+            Dim dtblSummary As DataTable
             Dim dtSetObjectSummary As New DataSet
 
             gf_Initializeform(dgvSelling, dgvPurchase, dgvUnrealProfit)
@@ -106,12 +106,12 @@ Public Class clsTrxAdvIntercoStockEntry
 
             ' The filter checkbox is ticked to match the row filter applied just below.
             dgvSummary.chkFilterBy.Checked = True
-            dtbell = CType(dgvSummary.dgvData.DataSource, DataTable)
+            dtblSummary = CType(dgvSummary.dgvData.DataSource, DataTable)
             ' The summary holds the whole current fiscal year, and this filter on the default view
             ' shows only the current period. CurrentPeriod 3 gives "FiscalPeriod = 3". The other
             ' periods stay in the table, so changing or clearing the filter needs no new query.
-            dtbell.DefaultView.RowFilter = "FiscalPeriod = " & clsData.CurrentPeriod & ""
-            dgvSummary.dgvData.DataSource = dtbell
+            dtblSummary.DefaultView.RowFilter = "FiscalPeriod = " & clsData.CurrentPeriod & ""
+            dgvSummary.dgvData.DataSource = dtblSummary
             gf_IntializeForm(cboEntity, lblPeriod, cboPeriod, cboImmediateHolding)
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
