@@ -635,8 +635,7 @@ Public Class clsTrx_BatchImportMapping
             If .Rows.Count > 0 Then
                 For intRow = 0 To .Rows.Count - 1
                     If .Rows(intRow).Cells("Fin_Entity_Main_Code").Value = cboEntity.Text("Fin_Entity_Main_Code") Then
-                        Dim STR As String = txtExportLocation.Text
-                        Dim Words() = Split(Trim(STR), "\")
+                        Dim Words() = Split(Trim(txtExportLocation.Text), "\")
                         .Rows(intRow).Cells("FileName").Value = Words(Words.Length - 1)
                         .Rows(intRow).Cells("Select").Value = True
                         Exit Sub

@@ -796,8 +796,7 @@ Public Class clsTrx_BatchImportTB
     Public Function gf_GetImportFileType(ByRef sFileName As String) As String
         Try
 
-            Dim sImportfile As String = Right(sFileName, 11)
-            Return sImportfile
+            Return Right(sFileName, 11)
 
         Catch ex As Exception
             Return ""
