@@ -1438,18 +1438,18 @@ Public Class clsAutomationAdvIntercoEliminationAsso
         Try
             gf_ExportTemplate = True
 
-            Dim dtInfo As Excel.Worksheet
-            Dim dtSubGroupList As Excel.Worksheet
-            Dim dtActualEntityList As Excel.Worksheet
-            Dim dtSegmentList As Excel.Worksheet
-            Dim dtEntitySelection As Excel.Worksheet
-            Dim dtInventorySelection As Excel.Worksheet
-            Dim dtEntityInventoryExclusion As Excel.Worksheet
-            Dim dtEffectivePercentage As Excel.Worksheet
-            Dim dtEntityList As Excel.Worksheet
-            Dim dtInventoryList As Excel.Worksheet
+            Dim wsInfo As Excel.Worksheet
+            Dim wsSubGroupList As Excel.Worksheet
+            Dim wsActualEntityList As Excel.Worksheet
+            Dim wsSegmentList As Excel.Worksheet
+            Dim wsEntitySelection As Excel.Worksheet
+            Dim wsInventorySelection As Excel.Worksheet
+            Dim wsEntityInventoryExclusion As Excel.Worksheet
+            Dim wsEffectivePercentage As Excel.Worksheet
+            Dim wsEntityList As Excel.Worksheet
+            Dim wsInventoryList As Excel.Worksheet
 
-            Dim dtWs As Excel.Worksheet
+            Dim ws As Excel.Worksheet
 
             Dim szDefaultLoc As String
             Dim sFileName As String, szCompCode As String
@@ -1519,13 +1519,13 @@ Public Class clsAutomationAdvIntercoEliminationAsso
             xlWBook = xlApp.Workbooks.Open(szDefaultLoc & "\" & sFileName & ".xls")
 
             'Default worksheet.
-            dtInfo = CType(xlWBook.Sheets.Item("Sheet1"), Excel.Worksheet)
+            wsInfo = CType(xlWBook.Sheets.Item("Sheet1"), Excel.Worksheet)
 
             ' Sheet1 to Sheet10 are taken in the order the tables were added to lDSExport in the
             ' declarations: main, sub group list, actual entity list, segment list, entity,
             ' inventory, exclusion, effective percentage, entity list, inventory list. Adding or
             ' reordering a table there must be matched here.
-            With dtInfo
+            With wsInfo
                 ' The five input sheets get exactly the names the import looks for. Changing a
                 ' name constant changes both the file written here and the file the import
                 ' accepts.
@@ -1533,8 +1533,8 @@ Public Class clsAutomationAdvIntercoEliminationAsso
                 .Tab.ColorIndex = 44
             End With
 
-            dtSubGroupList = CType(xlWBook.Sheets.Item("Sheet2"), Excel.Worksheet)
-            With dtSubGroupList
+            wsSubGroupList = CType(xlWBook.Sheets.Item("Sheet2"), Excel.Worksheet)
+            With wsSubGroupList
                 ' Row 1 is removed, then a title row and a blank row are inserted. Each list sheet
                 ' ends up with its title in A1, row 2 empty, and the remaining rows starting at
                 ' row 3.
@@ -1547,8 +1547,8 @@ Public Class clsAutomationAdvIntercoEliminationAsso
                 .Range("A2").EntireRow.Insert()
             End With
 
-            dtActualEntityList = CType(xlWBook.Sheets.Item("Sheet3"), Excel.Worksheet)
-            With dtActualEntityList
+            wsActualEntityList = CType(xlWBook.Sheets.Item("Sheet3"), Excel.Worksheet)
+            With wsActualEntityList
                 .Range("A1", "A1").EntireRow.Delete()
                 .Name = strActualEntityListWsName
                 .Range("A1").EntireRow.Insert()
@@ -1558,8 +1558,8 @@ Public Class clsAutomationAdvIntercoEliminationAsso
                 .Range("A2").EntireRow.Insert()
             End With
 
-            dtSegmentList = CType(xlWBook.Sheets.Item("Sheet4"), Excel.Worksheet)
-            With dtSegmentList
+            wsSegmentList = CType(xlWBook.Sheets.Item("Sheet4"), Excel.Worksheet)
+            With wsSegmentList
                 .Range("A1", "A1").EntireRow.Delete()
                 .Name = strSegmentListWsName
                 .Range("A1").EntireRow.Insert()
@@ -1569,8 +1569,8 @@ Public Class clsAutomationAdvIntercoEliminationAsso
                 .Range("A2").EntireRow.Insert()
             End With
 
-            dtEntitySelection = CType(xlWBook.Sheets.Item("Sheet5"), Excel.Worksheet)
-            With dtEntitySelection
+            wsEntitySelection = CType(xlWBook.Sheets.Item("Sheet5"), Excel.Worksheet)
+            With wsEntitySelection
                 ' Only row 1 is removed on the input sheets, so every remaining row moves up by
                 ' one.
                 .Range("A1", "A1").EntireRow.Delete()
@@ -1579,8 +1579,8 @@ Public Class clsAutomationAdvIntercoEliminationAsso
             End With
 
 
-            dtInventorySelection = CType(xlWBook.Sheets.Item("Sheet6"), Excel.Worksheet)
-            With dtInventorySelection
+            wsInventorySelection = CType(xlWBook.Sheets.Item("Sheet6"), Excel.Worksheet)
+            With wsInventorySelection
                 .Range("A1", "A1").EntireRow.Delete()
                 .Name = strInventoryWsName
                 ' "@" is Excel's Text format, so inventory codes typed here, such as "007", keep
@@ -1590,8 +1590,8 @@ Public Class clsAutomationAdvIntercoEliminationAsso
                 .Tab.ColorIndex = 44
             End With
 
-            dtEntityInventoryExclusion = CType(xlWBook.Sheets.Item("Sheet7"), Excel.Worksheet)
-            With dtEntityInventoryExclusion
+            wsEntityInventoryExclusion = CType(xlWBook.Sheets.Item("Sheet7"), Excel.Worksheet)
+            With wsEntityInventoryExclusion
                 .Range("A1", "A1").EntireRow.Delete()
                 .Name = strEntityInventoryExclusionWsName
                 ' Column D holds the inventory code on the exclusion sheet. It gets the same Text
@@ -1601,8 +1601,8 @@ Public Class clsAutomationAdvIntercoEliminationAsso
                 .Tab.ColorIndex = 44
             End With
 
-            dtEffectivePercentage = CType(xlWBook.Sheets.Item("Sheet8"), Excel.Worksheet)
-            With dtEffectivePercentage
+            wsEffectivePercentage = CType(xlWBook.Sheets.Item("Sheet8"), Excel.Worksheet)
+            With wsEffectivePercentage
                 .Range("A1", "A1").EntireRow.Delete()
                 .Name = strEffectivePercentageWsName
                 ' Six decimal places with thousands separators: 12.5 shows as 12.500000 and 1234
@@ -1612,8 +1612,8 @@ Public Class clsAutomationAdvIntercoEliminationAsso
                 .Tab.ColorIndex = 44
             End With
 
-            dtEntityList = CType(xlWBook.Sheets.Item("Sheet9"), Excel.Worksheet)
-            With dtEntityList
+            wsEntityList = CType(xlWBook.Sheets.Item("Sheet9"), Excel.Worksheet)
+            With wsEntityList
                 .Range("A1", "A1").EntireRow.Delete()
                 .Name = strEntityListWsName
                 .Range("A1").EntireRow.Insert()
@@ -1623,8 +1623,8 @@ Public Class clsAutomationAdvIntercoEliminationAsso
                 .Range("A2").EntireRow.Insert()
             End With
 
-            dtInventoryList = CType(xlWBook.Sheets.Item("Sheet10"), Excel.Worksheet)
-            With dtInventoryList
+            wsInventoryList = CType(xlWBook.Sheets.Item("Sheet10"), Excel.Worksheet)
+            With wsInventoryList
                 .Range("A1", "A1").EntireRow.Delete()
                 .Name = strInventoryListWsName
                 .Range("A1").EntireRow.Insert()
@@ -1636,28 +1636,28 @@ Public Class clsAutomationAdvIntercoEliminationAsso
 
             ' DisplayGridlines belongs to the window and affects the active sheet, so each sheet
             ' is activated in turn.
-            For Each dtWs In xlWBook.Worksheets
-                dtWs.Activate()
+            For Each ws In xlWBook.Worksheets
+                ws.Activate()
                 xlApp.ActiveWindow.DisplayGridlines = True
             Next
 
             ' The main sheet is activated before its freeze at C2, which keeps row 1 and columns A
             ' and B in view.
-            dtInfo.Activate()
-            dtInfo.Cells(1, 1).Select()
+            wsInfo.Activate()
+            wsInfo.Cells(1, 1).Select()
 
             'Call subroutine to freeze panel
-            FMergeBusiness.clsExtended.gf_FreezePanel("C2", dtInfo, xlApp, xlWBook)
+            FMergeBusiness.clsExtended.gf_FreezePanel("C2", wsInfo, xlApp, xlWBook)
 
             ' Freezing at B4 keeps rows 1 to 3 and column A of the inventory list in view.
-            dtInventoryList.Activate()
-            dtInventoryList.Cells(1, 1).Select()
+            wsInventoryList.Activate()
+            wsInventoryList.Cells(1, 1).Select()
 
             'Call subroutine to freeze panel
-            FMergeBusiness.clsExtended.gf_FreezePanel("B4", dtInventoryList, xlApp, xlWBook)
+            FMergeBusiness.clsExtended.gf_FreezePanel("B4", wsInventoryList, xlApp, xlWBook)
 
             ' The main sheet is selected last, so the saved workbook opens on it.
-            dtInfo.Select()
+            wsInfo.Select()
 
             xlWBook.Save()
 
