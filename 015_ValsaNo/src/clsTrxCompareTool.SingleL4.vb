@@ -417,18 +417,18 @@ Partial Public Class clsTrxCompareTool
     ''' </summary>
     Public Sub gs_SingleL4_AmtEdit(ByRef sFin_COA_Code As String, ByRef dtblL4 As DataTable, ByRef dtblL3 As DataTable, ByRef dtblL2 As DataTable, ByRef dtblJr As DataTable)
         Dim iCounter As Integer
-        Dim dtblCOA As DataSet
+        Dim dsCOA As DataSet
         Dim sFin_COA_Level3_Code As String
         Dim sFin_COA_Level2_Code As String
         Try
             sFin_COA_Level3_Code = ""
             sFin_COA_Level2_Code = ""
-            dtblCOA = New DataSet
+            dsCOA = New DataSet
 
             'retrieve L3 COA from the selected L4 COA record
-            dtblCOA = gf_RetrieveCOARecord(sFin_COA_Code)
+            dsCOA = gf_RetrieveCOARecord(sFin_COA_Code)
 
-            With dtblCOA
+            With dsCOA
                 If .Tables.Count > 0 Then
                     With .Tables(0)
                         If .Rows.Count > 0 Then
