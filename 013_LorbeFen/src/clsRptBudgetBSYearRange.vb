@@ -513,7 +513,7 @@ Public Class clsRptBudgetBSYearRange
             prmLatestYrLeft = New SqlParameter("@LatestYrLeft", SqlDbType.Bit)
             prmLatestYrLeft.Value = chkYearLeft.Checked
 
-            'TFS ID: 16035 - Mutliple-Actual Only
+            'Mutliple-Actual Only
             prmCustomDetailTotalOnly = New SqlParameter("@CustomDetailTotalOnly", SqlDbType.Bit)
             prmCustomDetailTotalOnly.Value = chkCustomDetailTotalOnly.Checked
 
@@ -611,7 +611,7 @@ Public Class clsRptBudgetBSYearRange
                 gf_Validate = False : Exit Function
             End If
 
-            'Ticket# 755694: Check required of Reporting Period
+            'Check required of Reporting Period
             If pgTransactionYearType <> "Year" Then
                 strErrPeriod = ""
                 If pgTransactionYearType = "Period" Then
@@ -629,7 +629,7 @@ Public Class clsRptBudgetBSYearRange
                     gf_Validate = False : Exit Function
                 End If
 
-                'Ticket# 854514, if user select latest year = openingmax period then check the value
+                'If user select latest year = openingmax period then check the value
                 If cboToYear.Text("Fin_Year_Code") = sFirstYearCode Then
                     strLastOpenPd = ""
                     strWhereCls = "WHERE GroupCode = '" & GroupId & "' AND Fin_Year_Code = '" & sFirstYearCode & "'"
@@ -699,7 +699,7 @@ Public Class clsRptBudgetBSYearRange
                 gf_Validate = False : Exit Function
             End If
 
-            'Check Report Format Selection - TFS ID 13245
+            'Check Report Format Selection
             intTmp = 0
             For i = 0 To dgReportList.RowCount - 1
                 If CBool(dgReportList.Rows(i).Cells("Select").Value) Then
