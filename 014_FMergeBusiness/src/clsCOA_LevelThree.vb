@@ -320,7 +320,6 @@ Public Class clsCOA_LevelThree
 
     End Function
 
-    'Added Ver2
     Public Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtDisableAccountCode As FMerge_TextBox, _
                                 ByRef txtAccountCode As FMerge_TextBox, ByRef txtDescription As FMerge_TextBox, _
                                 ByRef cboLevel2AccountCode As FMerge_LookUp, ByRef sFinCode As String) As Boolean

@@ -12,9 +12,6 @@ Partial Public Class clsCashFlowStatement
     ''' </summary>
     ''' <param name="blnIsSave"></param>
     ''' <returns>True/False</returns>
-    ''' <remarks>
-    '''     11/20/2014 Issue 2054:  Refactor, change function
-    ''' </remarks>
     ''' ----------------------------------------------------------------------------
     Public Function gf_ValidateUserSecurities(ByRef blnIsSave As Boolean) As Boolean
         Try
@@ -42,10 +39,6 @@ Partial Public Class clsCashFlowStatement
     ''' This function validates the user security for viewing the report
     ''' </summary>
     ''' <returns>True/False</returns>
-    ''' <remarks>
-    '''     11/20/2014 Issue 2054:  Refactor, change function
-    '''     9/17/2015 Issue 3779: fix bug Enable Print Setup button
-    ''' </remarks>
     ''' ----------------------------------------------------------------------------
     Public Function gf_ValidateReportUserSecurities() As Boolean
         Try
@@ -66,9 +59,6 @@ Partial Public Class clsCashFlowStatement
     ''' This function validates the user security for the batch process action
     ''' </summary>
     ''' <returns>True/False</returns>
-    ''' <remarks>
-    '''     11/20/2014 Issue 2054:  Refactor, change function
-    ''' </remarks>
     ''' ----------------------------------------------------------------------------
     Public Function gf_ValidateBatchProcessUserSecurities() As Boolean
         Try

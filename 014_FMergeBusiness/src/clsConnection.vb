@@ -84,7 +84,6 @@ Public Class clsConnection
 
     '+++VERSION:2.2++++
     'Purpose:Execute SQL statement and return a dataset.
-    'Added wi6006
     '---END---
     Public Shared Function gf_ExecuteDataset(ByVal strSQL As String) As DataSet
         Dim dtsTemp As DataSet
@@ -117,7 +116,6 @@ Public Class clsConnection
     '+++VERSION:2.2++++
     'Purpose:Execute SQL Statement or SQL SP use ExecuteNonQuery
     '---END---
-    '++START 3.5
     Public Shared Function gf_ExecuteStoredProcedure(ByVal commandType As CommandType, ByVal commandText As String, ByVal ParamArray commandParameters() As SqlParameter) As Object
         ' Always runs on its own connection from strConnection, outside any shared transaction.
         ' gf_RollbackTrans does not undo it, and it may wait on rows locked by an open
@@ -127,7 +125,6 @@ Public Class clsConnection
 
     '+++VERSION:2.7++++
     'Purpose:Execute SQL Statement or SQL SP use ExecuteNonQuery
-    'WI6006
     '---END---
     ' Note: Use this function if you always embed in transaction
     Public Shared Function gf_ExecuteStoredProcedure(ByVal bSQLTrans As Boolean, ByVal commandType As CommandType, ByVal commandText As String, ByVal ParamArray commandParameters() As SqlParameter) As Object
@@ -161,8 +158,6 @@ Public Class clsConnection
         ' or gf_RollbackTrans.
         Return SqlHelper.ExecuteDataset(objSQLTransaction, commandType, commandText, commandParameters)
     End Function
-
-    '++End 3.5
 
 #End Region
 
@@ -494,11 +489,11 @@ Errorhandler:
 
     '+++VERSION:2.7++++
     'Purpose:Create Network Connection
-    'Add wi7365 Use named instance instead of TCP port 'FMergePortTCP'
+    'Use named instance instead of TCP port 'FMergePortTCP'
     '---END---
     Public Shared Function gf_LoadNetworkConnectionbutton(Optional ByRef strApplicationPath As String = "") As Boolean
         Try
-            '++ 7365 Use named instance instead of TCP port 'FMergePortTCP'
+            'Use named instance instead of TCP port 'FMergePortTCP'
             Dim dtbTmp As New DataTable
             Dim strFileName As String = Application.StartupPath & "\FMerge_Info.lic"
             Dim dtsTmp As New DataSet
@@ -525,13 +520,12 @@ Errorhandler:
                 r_Row = Nothing
                 ' An empty server name returns False with strConnection unchanged.
                 If myServer.ServerName <> "" Then
-                    '++ 7365 Use named instance instead of TCP port 'FMergePortTCP'
+                    'Use named instance instead of TCP port 'FMergePortTCP'
 
                     strConnection = "Data Source=" & myServer.ServerName & ";" & _
                                 "Initial Catalog=" & strDbFilename & ";" & _
                                 "User ID=" & myServer.UserId & ";" & _
                                 "Password=" & myServer.UserPassword
-                    '++ End 7365
 
 
                     If Not clsConnection.CheckConnectionString(strConnection) Then
@@ -566,7 +560,6 @@ Errorhandler:
             End If
         End Try
     End Function
-    '++WI18957
     Public Shared Function gf_NewExecuteDataset(ByVal commandText As String) As DataSet
         ' Always uses its own connection from strConnection and ignores the shared transaction, so
         ' it reads outside any open transaction and may wait on rows that transaction locks.
@@ -623,6 +616,5 @@ Errorhandler:
             Return dtTmp
         End Using
     End Function
-    '++End WI18957
 #End Region
 End Class

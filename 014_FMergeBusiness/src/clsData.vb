@@ -889,7 +889,7 @@ Public MustInherit Class clsData
     End Function
 
     ''' <summary>
-    ''' Added on 20101014 (Bug Fixed 9) : Adding param bIsNextYear
+    ''' Added on 20101014 : Adding param bIsNextYear
     ''' Added on 20080822 [Validate on lock date by code. use to call on WUC_DataLocator]
     ''' </summary>
     ''' <param name="dtpDate"></param>
@@ -910,7 +910,7 @@ Public MustInherit Class clsData
                 ' message instead: pass "x", and on a locked date sReturnMsg is replaced by the
                 ' resource text with no dialog.
                 If sReturnMsg = "" Then
-                    'Bug fixed 9 : Changing the Msg to Invalid date (add B after)
+                    'Changing the Msg to Invalid date (add B after)
                     'Added to check if the user is on next year...if on next year bypass 
                     'the 1st check and go to teh second check
                     If bIsNextYear = False Then
@@ -1002,7 +1002,7 @@ Public MustInherit Class clsData
     End Function
 
     ''' <summary>
-    ''' Added on 20101014 (Bug Fixed 9) : Adding param bIsNextYear
+    ''' Added on 20101014 : Adding param bIsNextYear
     ''' Added on 20080822 [Validate on lock date by code. Child form without LookUP control but using period code]
     ''' </summary>
     ''' <param name="sPeriodCode"></param>

@@ -268,10 +268,8 @@ Partial Public Class clsImport : Inherits clsData
         Dim lParamTaxExpensesCode As SqlParameter
         Dim lParamDepnCode As SqlParameter
         Dim lParamAccDepnCode As SqlParameter
-        'bug-id 166- added 06/06/2014
         Dim lParamHistoricalRecord As SqlParameter
         Dim lParamTaxExpCodeRealisation As SqlParameter
-        'ended - bug-id 166- added 06/06/2014
 
         Dim lstrrowCount() As DataRow
 
@@ -298,10 +296,8 @@ Partial Public Class clsImport : Inherits clsData
             lParamTaxExpensesCode = New SqlParameter("@Fin_TaxExpensesCode", SqlDbType.Int)
             lParamDepnCode = New SqlParameter("@Fin_DepnCode", SqlDbType.Int)
             lParamAccDepnCode = New SqlParameter("@Fin_AccDepnCode", SqlDbType.Int)
-            'bug-id 166 - added 06/06/2014
             lParamHistoricalRecord = New SqlParameter("@HistoricalRecord", SqlDbType.Bit)
             lParamTaxExpCodeRealisation = New SqlParameter("@Fin_TaxExpCodeRealisation", SqlDbType.Int)
-            'end bug-id 166 - added 06/06/2014
 
             lstrrowCount = dtInvTranSetupExtra.Select("Fin_InvTranSetupCode = '" & Replace(sFinInvTranSetupCode, "'", "''") & "'")
             If lstrrowCount.Length > 0 Then
@@ -338,11 +334,9 @@ Partial Public Class clsImport : Inherits clsData
                     lParamTaxExpensesCode.Value = pf_COA4(clsExtended.IsDBNumberNothing(lstrrowCount(lintCount)("Fin_TaxExpensesCode")))
                     lParamDepnCode.Value = pf_COA4(clsExtended.IsDBNumberNothing(lstrrowCount(lintCount)("Fin_DepnCode")))
                     lParamAccDepnCode.Value = pf_COA4(clsExtended.IsDBNumberNothing(lstrrowCount(lintCount)("Fin_AccDepnCode")))
-                    'bug-id 166 - added 06/06/2014
                     lParamHistoricalRecord.Value = lstrrowCount(lintCount)("HistoricalRecord")
 
                     lParamTaxExpCodeRealisation.Value = pf_COA4(clsExtended.IsDBNumberNothing(lstrrowCount(lintCount)("Fin_TaxExpCodeRealisation")))
-                    'end bug-id 166 - added 06/06/2014
 
                     If clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, lstrSqlStmt, lParamInvTranSetupCode, lParamSalesCode, lParamSalesDisposalAmt, lParamPurchOriCostCode, lParamPurchOriCostAmt, _
                                                                lParamOriAccDepnCode, lParamOriAccDepnAmt, lParamUnrealProfCode, lParamUnrealProfAmt, lParamFinTaxRateCatCode, lParamTaxRate, _

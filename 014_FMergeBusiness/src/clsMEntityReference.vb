@@ -191,7 +191,7 @@ Public Class clsMEntityReference
                 Return False
             End If
 
-            'incident 18994 Validate invalid code
+            'Validate invalid code
             str = txtCode.Text
             If str.Contains(" ") Then
                 ErrorProvider.SetError(txtCode, resourcesError.GetString("CodeWithSpace"))

@@ -243,7 +243,6 @@ Public Class clsRptIntercoDetails
 
             '-- Show report
             If objReport.Tables.Count > 0 Then
-                ' fix bug 923 
                 ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, objReport, strReportHeader, strTempTable, strReportPath, strReportTitle, strReportSubTitle))
             End If
 
@@ -368,7 +367,6 @@ Public Class clsRptIntercoDetails
 
             '-- Show report
             If objReport.Tables.Count > 0 Then
-                ' fix bug 923
                 ShowForm(gclsReport.gf_ExecuteReport(True, Rpt_Container, objReport, strReportHeader, strTempTable, strReportPath, strReportTitle, strReportSubTitle))
             End If
 

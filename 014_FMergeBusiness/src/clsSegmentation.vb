@@ -77,17 +77,17 @@ Public Class clsSegmentation
                 End With
                 .Columns.Insert(5, New DataGridViewCheckBoxColumn)
                 With .Columns(5)
-                    .HeaderText = "Customer Location" 'Ver140.00
-                    .Name = "CustomerLocation" 'Ver140.00
+                    .HeaderText = "Customer Location"
+                    .Name = "CustomerLocation"
                     .Width = Len(.HeaderText) * 6
                     .ReadOnly = False
                 End With
                 .Columns.Insert(6, New DataGridViewCheckBoxColumn)
                 With .Columns(6)
-                    .HeaderText = "Asset Location" 'Ver140.00
+                    .HeaderText = "Asset Location"
                     ' The name differs from the header text because cell lookups and the query's
                     ' column use CustomerAssets.
-                    .Name = "CustomerAssets" 'Ver140.00
+                    .Name = "CustomerAssets"
                     .Width = Len(.HeaderText) * 7
                     .ReadOnly = False
                 End With

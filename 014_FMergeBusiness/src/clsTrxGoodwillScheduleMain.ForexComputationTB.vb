@@ -77,16 +77,16 @@ Partial Public Class clsTrxGoodwillScheduleMain
     ''                         
     ''                 
     ''   :Created      2/3/2010  [3.1]
-    '''  :Modified    11/25/2010 <BUG RCT1 ID 0000050 / REF MOM-06>
+    '''  :Modified    11/25/2010
     '''  :Add case for "W_AssociatedGoodwill","W_ComputationMinorityInterestPL","W_ComputationMIExchangeReserveTB","W_AcquisitionGoodwill_PreSubsiShares"
-    '''  :Modified    12/06/2010 <BUG RCT2 - Disposal of Subsidiary to Associate flow>
+    '''  :Modified    12/06/2010 <Disposal of Subsidiary to Associate flow>
     '''  :Add case for "W_DisposalGainLoss_SubsiToAss"
-    '''  :Modified    28/03/2011 <FIN A21 - CP8 Gain/Loss upon disposal of investment to associates>
+    '''  :Modified    28/03/2011 <Gain/Loss upon disposal of investment to associates>
     '''  :Add case for "W_ComputationMIPnLForPMAcqTB"
-    '''  :Modified   12/06/2011  <FIN A26>
+    '''  :Modified   12/06/2011
     '''  :Add  "W_ComputationMinorityInterestPL" 
-    '''  :Modified   18/12/2011  <Add  "W_MinorityInterestForexExchangeReserve" Issue ID: 854169, Bug ID: 0000223 – Add new field Minority Interest in Exchange Reserve line item.>
-    '''  :Modified   28/12/2011  <FIN-A37 Add "W_AcquisitionGoodwill_PreSubsiShares">
+    '''  :Modified   18/12/2011  <Add  "W_MinorityInterestForexExchangeReserve" – Add new field Minority Interest in Exchange Reserve line item.>
+    '''  :Modified   28/12/2011  <Add "W_AcquisitionGoodwill_PreSubsiShares">
     ''---------------------------------------------------------------------
     Public Sub ForexComputationTB(ByRef dgTB As DrateTix.FMerge_DataGridViewEntry, ByVal iRows As Integer, ByVal sWizard As String, ByRef numTotalDebit As DrateTix.FMerge_NumberBox, ByRef numTotalCredit As DrateTix.FMerge_NumberBox)
         Dim sumDebit As Double
