@@ -10,7 +10,6 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
     ' Modification
     'Date           Done By             Reason
     '――――――――       ――――――――――――――      ―――――――――――――――――――――――――――――――――――――――――
-    'cles769        Change Request
     '*************************************************************************************************************************************
     Private pclsDataExtractExportTemptPack As clsDataExtractExportTemptPack
     ''' <summary>

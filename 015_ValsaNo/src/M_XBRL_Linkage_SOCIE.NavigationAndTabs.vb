@@ -13,7 +13,6 @@ Partial Public Class M_XBRL_Linkage_SOCIE
             ' saving, so unsaved edits are dropped. If the security check, validation or save
             ' fails, the form stays on the current record.
             If FMergeBusiness.clsData.gf_NavigateRecord(mblnDirty) = System.Windows.Forms.DialogResult.Yes Then
-                'Mantis 0000291
                 If pclsMXBRLLinkageCOA.gf_ValidateUserSecurities(True) = True Then
                     If .gf_Validate(objErrorProvider, txtCode, txtDesc, sFinCode, cboObreRixSource, tabXBRL, cboTransType, cboXBRLSet, cboSOCIEMainCategory, cboSOCIESubCategory, cboXBRLWorksheet, cboXBRLCategory, cboSOCIEMainTransaction, cboSOCIESubTransFrom, cboSOCIESubTransTo, cboXBRLSection, cboXBRLItem, chkNotDefaultValueType, cboValueType, dgvCategory, lblEntityCategory, dgvItem, lblEntityItem, sSOCIETranxType) Then
                         ' The summary grid is rebuilt before NavigateDown runs, because
@@ -42,7 +41,6 @@ ErrHandlerToolbarDown:
         On Error GoTo ErrHandlerToolbarUp
         With pclsMXBRLLinkageSOCIE
             If FMergeBusiness.clsData.gf_NavigateRecord(mblnDirty) = System.Windows.Forms.DialogResult.Yes Then
-                'Mantis 0000291
                 If pclsMXBRLLinkageCOA.gf_ValidateUserSecurities(True) = True Then
                     If .gf_Validate(objErrorProvider, txtCode, txtDesc, sFinCode, cboObreRixSource, tabXBRL, cboTransType, cboXBRLSet, cboSOCIEMainCategory, cboSOCIESubCategory, cboXBRLWorksheet, cboXBRLCategory, cboSOCIEMainTransaction, cboSOCIESubTransFrom, cboSOCIESubTransTo, cboXBRLSection, cboXBRLItem, chkNotDefaultValueType, cboValueType, dgvCategory, lblEntityCategory, dgvItem, lblEntityItem, sSOCIETranxType) Then
                         If .gf_SaveRecord(sFinCode, txtCode, txtDesc, cboObreRixSource, cboTransType, cboSOCIESubCategory, cboXBRLCategory, cboSOCIESubTransFrom, cboSOCIESubTransTo, cboXBRLItem, cboNature, chkNotDefaultValueType, cboValueType, dgvCategory, dgvItem, Me.Name) Then

@@ -284,25 +284,25 @@ Public Class Rpt_Compare_Rpt_Batch
     End Sub
 
     Private Sub cboPeriod_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboPeriod.DataCompleteBinding
-        '(QAA-132)Hide ID column
+        'Hide ID column
         Dim dgv As DataGridView
         ' Which columns exist depends on pgTransactionYearType. Columns(name) gives Nothing for a
         ' missing column, and the next property access then throws.
         dgv = cboPeriod.frmLookUpDGV.dgvLookUp
 
-        If pclsRptCompareRptBatch.pgTransactionYearType = "Year" Then '(QAA-019)
-            dgv.Columns("Fin_Period_Code").Visible = False '(QAA-132)
-            dgv.Columns("Fin_Year_Code").Visible = False '(QAA-132)
+        If pclsRptCompareRptBatch.pgTransactionYearType = "Year" Then
+            dgv.Columns("Fin_Period_Code").Visible = False
+            dgv.Columns("Fin_Year_Code").Visible = False
             dgv.Columns("FiscalYear").HeaderText = "Financial Year"
             dgv.Columns("FiscalYear").Width = 105
 
         ElseIf pclsRptCompareRptBatch.pgTransactionYearType = "Quarter" Then
-            dgv.Columns("Fin_Period_Code").Visible = False '(QAA-132)
+            dgv.Columns("Fin_Period_Code").Visible = False
             dgv.Columns("Fin_Quater_Code").HeaderText = "Financial Quarter"
 
         Else
-            dgv.Columns("Fin_Period_Code").Visible = False '(QAA-132)
-            dgv.Columns("RowNo").Visible = False '(QAA-132)
+            dgv.Columns("Fin_Period_Code").Visible = False
+            dgv.Columns("RowNo").Visible = False
             dgv.Columns("FiscalPeriod").HeaderText = "Financial Period"
             dgv.Columns("FiscalPeriod").Width = 105
         End If

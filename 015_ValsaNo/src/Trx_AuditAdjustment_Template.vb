@@ -77,9 +77,6 @@ Public Class Trx_AuditAdjustment_Template
 #Region "CONTROL"
 
 #Region "Lookup"
-    ''' <summary>
-    ''' ACC-747
-    ''' </summary>
     Private Sub cboInvestingCo_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboInvestingCo.DataCompleteBinding
         cboGroupDetailDataBinding(cboInvestingCo)
     End Sub

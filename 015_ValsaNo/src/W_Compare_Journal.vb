@@ -154,9 +154,7 @@ Partial Public Class W_Compare_Journal
                     If bCellIsChange = True Then
                         pclsWCompareJournal.gf_GetChartOfAccDesc(dgResultJournal, e.ColumnIndex, e.RowIndex, False)
 
-                        'Mantis 0008354
                         pclsWCompareJournal.RetrieveDefaultCustLocAssetBusiness(cboEntity.Text("FIn_Entity_Main_Code"), dgResultJournal, dgResultJournal.Rows.Item(e.RowIndex).Cells(0).Tag, e.RowIndex)
-                        'End Mantis 0008354
 
                         If IsDBStrNull(dgResultJournal.Rows.Item(e.RowIndex).Cells(e.ColumnIndex).Tag) <> "" Then
                             Dim pclsTrxCompareTab As clsTrxCompareTool
