@@ -230,7 +230,7 @@ Public Class clsAutomationCurrencySchedule
                 End If
             Next
             If blnWsFlag = False Then
-                gclsError.gf_ErrorHandler("InvalidIncorrectFile", MessageBoxButtons.OK, MessageBoxIcon.Error, False)   'ADDED JIRA #1792
+                gclsError.gf_ErrorHandler("InvalidIncorrectFile", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                 gf_KillExcelProcess(oExcel, oBook)
                 Return False
             End If
@@ -239,7 +239,7 @@ Public Class clsAutomationCurrencySchedule
             lngRowCount = pclsAutomationCOA.gf_FindLastRow(oExcel, oBook, oSheet, sOriWorksheetName)
             ' A sheet with no rows ends the import before the old error sheet is touched.
             If lngRowCount = 0 Then
-                gclsError.gf_ErrorHandler("NoData", MessageBoxButtons.OK, MessageBoxIcon.Error, False) 'ADDED JIRA #1792
+                gclsError.gf_ErrorHandler("NoData", MessageBoxButtons.OK, MessageBoxIcon.Error, False)
                 gf_ImportCurrencySchedule = False
                 gf_KillExcelProcess(oExcel, oBook)
                 Exit Function

@@ -134,11 +134,10 @@ Partial Public Class clsAutomationDEETemptSetup : Inherits clsData
 #End Region
 
 #Region " ValidatedImportDEEBudgetExcel "
-    '<Method info> PROG-02 (Scenario 2.4)
-    '<Valicated> PROG-02-010 (Scenario 2.4):Validated Template Setup Code
-    '<Valicated> PROG-02-020 (Scenario 2.4):Validated DEnE Template Setup Code and Description duplicated
-    '<Valicated> PROG-02-030 (Scenario 2.4):Validated Budget Plan
-    '<Valicated> PROG-02-050 (Scenario 2.4):Validated DEnE Actual Line Jr Ent Code
+    '<Valicated> Validated Template Setup Code
+    '<Valicated> Validated DEnE Template Setup Code and Description duplicated
+    '<Valicated> Validated Budget Plan
+    '<Valicated> Validated DEnE Actual Line Jr Ent Code
     '<Valicated> gf_ValidatedImportDEETemptSetupExcelCommon
     Private Function gf_ValidatedImportDEEBudgetExcel(ByRef lExcelDataset As DataSet _
                                       , ByRef tblErrorLog As DataTable _

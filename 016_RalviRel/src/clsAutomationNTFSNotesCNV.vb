@@ -135,7 +135,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To import NTFS Notes Conversion from the excel file
     ' Created On : 3 Sept 2014
-    ' Reference     : Task 3888
     '===========================================================
     Public Function gf_ImportNTFSNotesCNV(ByRef txtDefaultLoc As FMerge_TextBox, _
                                                      ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
@@ -440,7 +439,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To build import data table
     ' Created On : 3 Sept 2014
-    ' Reference     : Task 3888
     '===========================================================
     Private Sub gf_BuildImportDataTable(ByRef dtblNTFSConversionRule As DataTable, _
                                         ByRef dtblNTFSNotesConversion As DataTable)
@@ -469,7 +467,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
     '===========================================================
     ' Description   : To validate the header names in the excel template
-    ' Reference : Task 11919
     '===========================================================
     Private Function gf_ValidateExcelColumnName(ByRef lExcelDataset As DataSet) As Boolean
 
@@ -537,7 +534,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate excel data before importing
     ' Created On : 4 Sept 2014
-    ' Reference     : Task 3888
     '===========================================================
     Private Function pf_ImportNTFSNotesCNVExcelValidation(ByRef lExcelDataset As DataSet, _
                                                           ByRef tblErrorLog As DataTable, _
@@ -767,7 +763,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate excel data against database data and internal comparison before importing
     ' Created On : 4 Sept 2014
-    ' Reference     : Task 3888
     '===========================================================
     Private Function gf_ValidatedImportNTFSNotesCNVExcel(ByRef lExcelDataset As DataSet, _
                                                      ByRef tblErrorLog As DataTable, _
@@ -1133,7 +1128,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate existing conversion notes record
     ' Created On : 9 Sept 2014
-    ' Reference     : Task 3770
     '===========================================================
     Private Function gf_ValidatedConversionNotes(ByRef sConversionRuleCode As String, _
                                                  ByRef sConversionDesc As String, _
@@ -1204,7 +1198,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate existing conversion rule code and conversion notes code duplicated set up before committing data (database)
     ' Created On : 9 Sept 2014
-    ' Reference     : Task 3770
     '===========================================================
     Private Function gf_ValidatedConversionNotesDuplicated(ByRef sConversionRuleCode As String, _
                                                            ByRef sConversionDesc As String, _
@@ -1271,7 +1264,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate existing conversion rule code and conversion notes Desc duplicated set up before committing data (database)
     ' Created On : 9 Sept 2014
-    ' Reference     : Task 3770
     '===========================================================
     Private Function gf_ValidatedConversionNotesDescDuplicated(ByRef sConversionRuleCode As String, _
                                                                ByRef sConversionDesc As String, _
@@ -1335,7 +1327,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate if existing conversion rule code and conversion notes exist before committing data (database)
     ' Created On : 9 Sept 2014
-    ' Reference     : Task 3770
     '===========================================================
     Private Function gf_ValidatedConversionNotesNotes(ByRef sConversionRuleCode As String, _
                                                       ByRef sConversionDesc As String, _
@@ -1401,7 +1392,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To save conversion notes record
     ' Created On : 4 Sept 2014
-    ' Reference     : Task 3888
     '===========================================================
     Private Function gf_SaveRecordConversionNote(ByRef dtblNTFSNotesConversion As DataTable) As Boolean
 
@@ -1521,7 +1511,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   :To export template to user selected directory
     ' Created On : 14 Aug 2014
-    ' Reference     : Task 3882
     '===========================================================
     Public Function gf_ExportTemplate(ByRef txtDefaultLoc As FMerge_TextBox, _
                                       ByRef txtFileName As FMerge_TextBox, _
@@ -1646,7 +1635,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   :To clear datatable
     ' Created On : 14 Aug 2014
-    ' Reference     : Task 3882
     '===========================================================
     Private Sub gf_ClearDatatable()
 
@@ -1691,7 +1679,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : Initialize dataset
     ' Created On : 14 Aug 2014
-    ' Reference     : Task 3882
     '===========================================================
     Private Function gf_InitializeExportDataTable() As Boolean
         ' Fills the three export tables for the current group. The first query uses inner
@@ -1808,7 +1795,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To change worksheet name & change worksheet tab color
     ' Created On : 14 Aug 2014
-    ' Reference     : Task 3882
     '===========================================================
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, _
                                             ByRef strFileName As String) As Boolean
@@ -1893,7 +1879,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate batch upload proces user
     ' Created On : 23 Sept 2014
-    ' Reference     : Task 3843
     '===========================================================
     Function gf_ValidateBatchProcessUserSecurities() As Boolean
         ' Access is decided by gf_ValidateAllowProcessForm for the form key

@@ -757,7 +757,7 @@ Public Class clsAutomationXBRLCat
                                     End If
                                 End If
 
-                                'Check Duplicate from Issue Tracking
+                                'Check Duplicate
                                 If blnPassValidation Then
                                     'Check Duplicate within Detail
                                     If sFin_XBRL_MainCat_Code <> "" Then
@@ -880,7 +880,7 @@ Public Class clsAutomationXBRLCat
                                     End If
                                 End If
 
-                                'Check duplicate from Issue Tracking during import
+                                'Check duplicate during import
                                 ' Validate if exist in DB but the IsTotal will not allow update
                                 If blnPassValidation Then
                                     If sFin_XBRL_MainCat_Code <> "" Then
@@ -913,7 +913,6 @@ Public Class clsAutomationXBRLCat
                                     End If
                                 End If
 
-                                'Issue Tracking 0000326
                                 If blnPassValidation Then
                                     If IsDBStrNull(.Rows(i).Item("IsTotal")) = "" Then
                                         sElementLabel = Trim(IsDBStrNull(.Rows(i).Item("ElementLabel")))
@@ -922,7 +921,6 @@ Public Class clsAutomationXBRLCat
                                     End If
                                 End If
 
-                                'Issue Tracking 0000326
                                 If IsDBStrNull(.Rows(i).Item("IsTotal")) = "" Then
                                     sElementId = Trim(.Rows(i).Item("ElementID"))
                                 Else

@@ -19,7 +19,6 @@ Partial Public Class clsRptPackageFSBatch
                                     ByRef chkCustomDetailTotalOnly As Windows.Forms.CheckBox, ByRef txtLocation As DrateTix.FMerge_TextBox,
                                     ByRef sWsDesc As String, ByRef sErrorMsg As String) As Boolean
         Try
-            '>>VM-848
             gf_InitializeDiscRpt = True
             Dim MyDataset As New DataSet
 
@@ -31,7 +30,6 @@ Partial Public Class clsRptPackageFSBatch
             Dim strGroupName As String = ""
             Dim strReportName As String = ""
             Dim strReportDesc As String = ""
-            '<<VM-848
             Dim rptViewer As New Microsoft.Reporting.WinForms.ReportViewer
             ' This is passed to every procedure as @intCustomize and stays 0 in this method.
             Dim singleDT As Integer = 0
@@ -64,14 +62,12 @@ Partial Public Class clsRptPackageFSBatch
                     '------------------------
                     gf_ProcessDiscRpt(cboFromPeriod, cboGroup, cboEntity, chkRemoveZero, chkShowDetail, cboLevel, rdYearToQuarter, singleDT, chkCustomDetailTotalOnly, MyDataset, strReportName, strGroupName, strReportDesc)
                 End If
-                '>>VM-848
                 If rdAnalysisComparison.Checked Then
                     ' This procedure gives month-by-month columns. The year-to-date variant below
                     ' goes through the same method with a different procedure name.
                     strSP = "Finproc_Rpt_ProfitLossMultiplePeriodByMonthly_DisclosureItems"
                     gf_ProcessDiscRptMutiP(cboFromPeriod, cboGroup, cboEntity, chkRemoveZero, chkShowDetail, cboLevel, singleDT, chkCustomDetailTotalOnly, strSP, MyDataset, strReportName, strGroupName, strReportDesc)
                 End If
-                '<<VM-848
                 If rdMultipleQuarterly.Checked Then
                     '------------------------
                     '20101118 change report name 
@@ -79,13 +75,11 @@ Partial Public Class clsRptPackageFSBatch
                     '------------------------
                     gf_ProcessDiscRptMutiQtr(cboFromPeriod, cboGroup, cboEntity, chkRemoveZero, chkShowDetail, cboLevel, singleDT, chkCustomDetailTotalOnly, MyDataset, strReportName, strGroupName, strReportDesc)
                 End If
-                '>>VM-848
                 'remark 20111216 multiple period should is year to date
                 If rdAnalysisComparisonYTD.Checked Then
                     strSP = "Finproc_Rpt_ProfitLossMultiplePeriod_DisclosureItems"
                     gf_ProcessDiscRptMutiP(cboFromPeriod, cboGroup, cboEntity, chkRemoveZero, chkShowDetail, cboLevel, singleDT, chkCustomDetailTotalOnly, strSP, MyDataset, strReportName, strGroupName, strReportDesc)
                 End If
-                '<<VM-848
             End If
 
             If chkCompare.Checked Then

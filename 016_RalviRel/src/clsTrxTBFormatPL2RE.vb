@@ -855,7 +855,7 @@ Public Class clsTrxTBFormatPL2RE
                                         ' debit therefore also skips the size check on credit,
                                         ' although the numeric check on credit still runs.
                                         If blnNoError = True Then
-                                            'Limit values for transaction Amount -- bug 0009916
+                                            'Limit values for transaction Amount
                                             If CDbl(clsExtended.IsDBStrNull(.Rows(Hrow).Item("Debit"))) >= 10000000000000.0 Then
                                                 ps_ImportTBExcelValidation(tblErrorLog, "C", Hrow + 1, 3, "")
                                                 pf_ImportTBExcelValidation = False
@@ -870,7 +870,7 @@ Public Class clsTrxTBFormatPL2RE
                                             blnNoError = False
                                         End If
                                         If blnNoError = True Then
-                                            'limit values for transaction amount --BUG 0009916
+                                            'limit values for transaction amount
                                             If CDbl(clsExtended.IsDBStrNull(.Rows(Hrow).Item("Credit"))) >= 10000000000000.0 Then
                                                 ps_ImportTBExcelValidation(tblErrorLog, "D", Hrow + 1, 3, "")
                                                 pf_ImportTBExcelValidation = False
@@ -1284,7 +1284,7 @@ Public Class clsTrxTBFormatPL2RE
                         newRow("Level4") = clsExtended.IsDBStrNull(.Rows(irowcnt)("Description"))
                         newRow("Debit") = clsExtended.IsDBNumberNull(.Rows(irowcnt)("Debit"))
                         newRow("Credit") = clsExtended.IsDBNumberNull(.Rows(irowcnt)("Credit"))
-                        'BUG 9279 : Decimal Place Rounding
+                        'Decimal Place Rounding
                         newRow("Debit") = Math.Round(newRow("Debit"), 2)
                         newRow("Credit") = Math.Round(newRow("Credit"), 2)
                         '==================================================

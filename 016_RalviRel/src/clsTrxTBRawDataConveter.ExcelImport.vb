@@ -486,11 +486,11 @@ Partial Public Class clsTrxTBRawDataConveter
                             ' rounds to 0 and its row can be dropped. Math.Round(x, 2) rounds
                             ' halves to even, so 0.125 becomes 0.12.
                             For intRow = 0 To .Rows.Count - 1
-                                '----- Round off to 2 decimal places per ticket 9422 =========================
+                                '----- Round off to 2 decimal places =========================
 
                                 .Rows(intRow).Item("Debit") = Math.Round(clsExtended.IsDBNumberNull(.Rows(intRow).Item("Debit")), 2)
                                 .Rows(intRow).Item("Credit") = Math.Round(clsExtended.IsDBNumberNull(.Rows(intRow).Item("Credit")), 2)
-                                '----- Round off to 2 decimal places per ticket 9422 =========================
+                                '----- Round off to 2 decimal places =========================
 
                             Next
 

@@ -121,7 +121,6 @@ Partial Public Class clsTrxTBRawDataConveter
                 'Validate COA Mapping (Default COA Mapping with Company COA Mapping
                 'Company Coa Mapping = Import file account code(Eg.TB AccSource) and 
                 'mapped Standard COA Map TB COA Map code
-                '+++++++++7.4.0 UAT Report 17++++++++++++++++
                 dgvDetail.Rows(intRow).Cells("Status").Value = "Validate COA Mapping with Effective COA Mapping"
                 dstTemp = New DataSet
 
