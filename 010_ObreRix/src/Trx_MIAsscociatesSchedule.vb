@@ -14,7 +14,7 @@ Public Class Trx_MIAsscociatesSchedule
     Private pclsWProcessOBTB As New clsWProcessOBTB
     Private pclsWProcessAssociate As New clsWProcessAssociate
     Private pclsTrxGoodwillExchangeReserve As New clsTrxGoodwillExchangeReserve
-    Private pclsDRAVEVIOForeignExchangeReserve As New clsDRAVEVIOForeignExchangeReserve
+    Private pclsWMIForeignExchangeReserve As New clsWMIForeignExchangeReserve
     Private pclsWMinorityInterestShareofProfit As New clsWMinorityInterestShareofProfit
     Private pclsWComputationMinorityInterest As New clsWComputationMinorityInterest
     Private pclsWAcquisitionGoodwill As New clsWAcquisitionGoodwill
@@ -1031,7 +1031,7 @@ Public Class Trx_MIAsscociatesSchedule
                 Dim ltxtTotalDebit As New FMerge_TextBox
                 Dim ltxtTotalCredit As New FMerge_TextBox
 
-                pclsDRAVEVIOForeignExchangeReserve.gf_Generate_Journal(dgResult _
+                pclsWMIForeignExchangeReserve.gf_Generate_Journal(dgResult _
                                                                 , cboAccount _
                                                                 , cboEntity _
                                                                 , cboPeriod _

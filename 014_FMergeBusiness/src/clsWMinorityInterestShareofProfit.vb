@@ -1067,7 +1067,7 @@ Public Class clsWMinorityInterestShareofProfit
         Dim strSQLStmt As String
         Dim i As Integer
         Dim iSelectCount As Integer
-        Dim objAudit As clsDRAVEVIOForeignExchangeReserve
+        Dim objAudit As clsWMIForeignExchangeReserve
         Try
 
             'inserting value into the @parameter to avoid sql injection vulnerability
@@ -1096,7 +1096,7 @@ Public Class clsWMinorityInterestShareofProfit
             cmdGroupCode.Value = gCompanyCode
             cmdBatchName.Value = strBatchName
             cmdWtype.Value = sFormName
-            objAudit = New clsDRAVEVIOForeignExchangeReserve
+            objAudit = New clsWMIForeignExchangeReserve
             If objAudit.gf_RetrieveDeleteRecord(strBatchName, sFormName) = 1 Then
                 If gf_AuditTrialInsert(sFormName, "", "", "", "", strBatchName, "", "", "", "", "", "", "", "", "Delete", True, "") = False Then
                     gf_RollbackTrans()

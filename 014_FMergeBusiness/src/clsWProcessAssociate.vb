@@ -818,7 +818,7 @@ Public Class clsWProcessAssociate
         Dim strStoredProcedure As String
         Dim i As Integer
         Dim intSelectRecord As Integer
-        Dim objForeignExchangeReserve As clsDRAVEVIOForeignExchangeReserve
+        Dim objForeignExchangeReserve As clsWMIForeignExchangeReserve
 
         Try
             spGroup = New SqlClient.SqlParameter("@GroupCode", SqlDbType.Int)
@@ -846,7 +846,7 @@ Public Class clsWProcessAssociate
             spBatchName.Value = strBatchName
             spW_Type.Value = sBatchFormName
 
-            objForeignExchangeReserve = New clsDRAVEVIOForeignExchangeReserve
+            objForeignExchangeReserve = New clsWMIForeignExchangeReserve
             ' A Delete audit entry is written only when gf_RetrieveDeleteRecord returns 1. A
             ' failed audit insert aborts the whole save.
             If objForeignExchangeReserve.gf_RetrieveDeleteRecord(strBatchName, sBatchFormName) = 1 Then

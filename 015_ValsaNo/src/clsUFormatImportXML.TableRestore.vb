@@ -592,5 +592,5 @@ End Class
 ''' Adds no members, so it behaves exactly as its base class.
 ''' </summary>
 Public Class clsW_BatchMIForeignExchangeReserve
-    Inherits clsDRAVEVIOForeignExchangeReserve
+    Inherits clsWMIForeignExchangeReserve
 End Class

@@ -67,7 +67,7 @@ Partial Public Class W_AcquisitionGoodwill
     Dim pclsPeriod As New FMergeBusiness.clsPeriod
     Dim pclsTrxEntity As New FMergeBusiness.clsTrxEntity
     Dim pclsTrxEntityTotalShareIssued As New FMergeBusiness.clsTrxEntityTotalShareIssued
-    Dim pclsDRAVEVIOForeignExchangeReserve As New FMergeBusiness.clsDRAVEVIOForeignExchangeReserve
+    Dim pclsWMIForeignExchangeReserve As New FMergeBusiness.clsWMIForeignExchangeReserve
 
     ''' <summary>
     ''' These Integer and Double fields start at zero for every new form. Anything that reads them

@@ -133,7 +133,7 @@ Partial Public Class W_AssociatedGoodwill
     Dim pclsPeriod As New clsPeriod
     Dim pclsTrxEntity As New clsTrxEntity
     Dim pclsTrxEntityTotalShareIssued As New clsTrxEntityTotalShareIssued
-    Dim pclsDRAVEVIOForeignExchangeReserve As New clsDRAVEVIOForeignExchangeReserve
+    Dim pclsWMIForeignExchangeReserve As New clsWMIForeignExchangeReserve
     ''' <summary>
     ''' Integer fields start at 0 and Double fields start at 0.0 until code assigns them. A value
     ''' read before its step has run is that default, not a looked-up value.

@@ -528,7 +528,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
             Dim strCurrency As String = ""
 
             clsConnection.gf_BeginTrans()
-            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkIsGroup, Me.Name, Postpone, False, strCurrency)
+            pclsWMIForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkIsGroup, Me.Name, Postpone, False, strCurrency)
             pclsWPiecemealAcquisitionGoodwill.gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, Nothing, numPercentage, 0, GoodWillCode, dtpDate, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, 0, 0, 0, 0, 0, 0, CInt(cboGroup.Text("Fin_Entity_Main_Code")), txtAggregateCode2.Text, chkIsGroup.Checked, "", 0)
             clsConnection.gf_CommitTrans()
 

@@ -20,7 +20,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     Private pclsWProcessDisposalTB As New FMergeBusiness.clsWProcessDisposalTB
     Private pclsWDisposalGainLoss As New FMergeBusiness.clsWDisposalGainLoss
     Private pclsWProcessTB As New FMergeBusiness.clsWProcessTB
-    Private pclsDRAVEVIOForeignExchangeReserve As New FMergeBusiness.clsDRAVEVIOForeignExchangeReserve
+    Private pclsWMIForeignExchangeReserve As New FMergeBusiness.clsWMIForeignExchangeReserve
 #End Region
 
     Public Sub New()

@@ -516,7 +516,7 @@ Partial Public Class W_ComputationMinorityInterest
             chkBox.Checked = False
 
             clsConnection.gf_BeginTrans()
-            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePrevious_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkBox, Me.Name, False)
+            pclsWMIForeignExchangeReserve.gf_ReversePrevious_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkBox, Me.Name, False)
             With pclsWPiecemealAcquisitionGoodwill
                 .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, _
                                  GoodWillCode, dtpDate, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, _

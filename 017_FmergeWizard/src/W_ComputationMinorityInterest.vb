@@ -93,7 +93,7 @@ Partial Public Class W_ComputationMinorityInterest
     Private pclsTrxEntityTotalShareIssued As New clsTrxEntityTotalShareIssued
     Private pclsWPiecemealAcquisitionGoodwill As New clsWPiecemealAcquisitionGoodwill
     Private pclsWAcquisitionGoodwill As New clsWAcquisitionGoodwill
-    Private pclsDRAVEVIOForeignExchangeReserve As New clsDRAVEVIOForeignExchangeReserve
+    Private pclsWMIForeignExchangeReserve As New clsWMIForeignExchangeReserve
     ''' <summary>
     ''' In VB a shared As clause types every name in the list, so both fields are Integer. They are
     ''' 0 until assigned, and 0 is indistinguishable here from an account code that was never

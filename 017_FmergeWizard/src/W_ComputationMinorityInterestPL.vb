@@ -139,7 +139,7 @@ Partial Public Class W_ComputationMinorityInterestPL
     Dim pclsWPiecemealAcquisitionGoodwill As New clsWPiecemealAcquisitionGoodwill
     Dim pclsWProcessDisposalTB As New clsWProcessDisposalTB
     Dim pclsWDisposalGainLoss As New clsWDisposalGainLoss
-    Dim pclsDRAVEVIOForeignExchangeReserve As New clsDRAVEVIOForeignExchangeReserve
+    Dim pclsWMIForeignExchangeReserve As New clsWMIForeignExchangeReserve
 
     ''' <summary>
     ''' These fields hold values across wizard steps, so a later page can read what an earlier page

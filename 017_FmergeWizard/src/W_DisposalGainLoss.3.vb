@@ -34,10 +34,10 @@ Partial Public Class W_DisposalGainLoss
             Dim blnEliminateDividend As Boolean
 
             ' The reversal runs before BeginTrans, so it is not part of the commit below.
-            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtJournal.Text, cboPeriod, chx, Me.Name, strError, False, strJournal)
+            pclsWMIForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtJournal.Text, cboPeriod, chx, Me.Name, strError, False, strJournal)
             ' This flag is only set by the reversal call above, so it must be read after that call
             ' and before the OCI reversal that uses it.
-            blnEliminateDividend = pclsDRAVEVIOForeignExchangeReserve.blnGotOverWriteJr
+            blnEliminateDividend = pclsWMIForeignExchangeReserve.blnGotOverWriteJr
 
 
             pclsWOCIMinorityShareofProfit.gs_ReversePreviousOCIJournal(chx, cboEntity, cboGroup, cboPeriod, txtOCIEntry.Text, strOCIError, strOCIJournal, dgOCIResult, dgResult, blnEliminateDividend)

@@ -17,7 +17,7 @@ Partial Public Class W_DisposalGainLoss
         pclsTrxEntity = New clsTrxEntity
         pclsTrxEntityTotalShareIssued = New clsTrxEntityTotalShareIssued
         pclsWOCIMinorityShareofProfit = New ValsaNo.clsW_OCIMinorityShareofProfit
-        pclsDRAVEVIOForeignExchangeReserve = New clsDRAVEVIOForeignExchangeReserve
+        pclsWMIForeignExchangeReserve = New clsWMIForeignExchangeReserve
         dgDisposalIII = New DrateTix.FMerge_DataGridViewEntry
         InitializeComponent()
     End Sub

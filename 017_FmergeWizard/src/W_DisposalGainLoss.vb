@@ -80,7 +80,7 @@ Partial Public Class W_DisposalGainLoss
     ''' </summary>
     Private dgDisposalIII As DrateTix.FMerge_DataGridViewEntry
     Private pclsWOCIMinorityShareofProfit As clsW_OCIMinorityShareofProfit
-    Private pclsDRAVEVIOForeignExchangeReserve As clsDRAVEVIOForeignExchangeReserve
+    Private pclsWMIForeignExchangeReserve As clsWMIForeignExchangeReserve
 
 
     'memeber variable((Web Variable))

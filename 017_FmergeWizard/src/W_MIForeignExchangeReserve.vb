@@ -7,7 +7,7 @@ Imports FMergeBusiness
 Imports FMergeControl
 Public Class W_MIForeignExchangeReserve
 
-    Dim pclsDRAVEVIOForeignExchangeReserve As New clsDRAVEVIOForeignExchangeReserve
+    Dim pclsWMIForeignExchangeReserve As New clsWMIForeignExchangeReserve
     Dim pclsWProcessAssociateTB As New clsWProcessAssociateTB
     Dim pclsWProcessOBTB As New clsWProcessOBTB
     Dim pclsJournal As New clsJournalEntry
@@ -26,7 +26,7 @@ Public Class W_MIForeignExchangeReserve
     Private Sub W_MIForeignExchangeReserve_Load(ByVal sender As Object, _
                                                 ByVal e As System.EventArgs) _
                                                 Handles MyBase.Load
-        With pclsDRAVEVIOForeignExchangeReserve
+        With pclsWMIForeignExchangeReserve
             .gf_IntializeForm(cboGroup, cboEntity, cboPeriod, lblPeriod, cboMI_BS)
         End With
         pclsJournal.gf_RetrieveRecord(dtpDate)
@@ -84,12 +84,12 @@ Public Class W_MIForeignExchangeReserve
         With cboPeriod.frmLookUpDGV.dgvLookUp
             ' The lookup's column names depend on the transaction year type, so each branch hides
             ' and labels a different set of columns.
-            If pclsDRAVEVIOForeignExchangeReserve.pgTransactionYearType = "Year" Then
+            If pclsWMIForeignExchangeReserve.pgTransactionYearType = "Year" Then
                 .Columns("Fin_Period_Code").Visible = False
                 .Columns("Fin_Year_Code").Visible = False
                 .Columns("FiscalYear").HeaderText = "Financial Year"
                 .Columns("FiscalYear").Width = 105
-            ElseIf pclsDRAVEVIOForeignExchangeReserve.pgTransactionYearType = "Quarter" Then
+            ElseIf pclsWMIForeignExchangeReserve.pgTransactionYearType = "Quarter" Then
                 .Columns("Fin_Period_Code").Visible = False
                 .Columns("Fin_Quater_Code").HeaderText = "Financial Quarter"
             Else
@@ -276,7 +276,7 @@ Public Class W_MIForeignExchangeReserve
                 .gf_WizardAcqInitialize(dgResult, cboEntity, Nothing, Nothing, 0, "", "")
                 dgResult.Enabled = False
             End With
-            With pclsDRAVEVIOForeignExchangeReserve
+            With pclsWMIForeignExchangeReserve
                 ' This runs after the grid is set up and before the record retrieval below. The
                 ' shared fields it is given are later saved by gf_SaveGoodwill on Next.
                 .gf_Generate_Journal(dgResult, cboMI_BS, cboEntity, cboPeriod, txtTotalDebit, txtTotalCredit, cboPercentageShareholding, numPercentage, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, chkIsGroup)
@@ -331,7 +331,7 @@ Public Class W_MIForeignExchangeReserve
             Dim strCurrency As String = ""
 
 
-            With pclsDRAVEVIOForeignExchangeReserve
+            With pclsWMIForeignExchangeReserve
                 ' This call runs before the save. Postpone and strCurrency are passed here and
                 ' later handed to the journal entry screen, so the journal screen gets whatever
                 ' values remain in them after this call.

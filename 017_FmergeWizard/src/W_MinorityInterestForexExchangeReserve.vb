@@ -107,7 +107,7 @@ Partial Public Class W_MinorityInterestForexExchangeReserve
     ''' This is a separate class and instance from the clsWMinorityInterestForexExchangeReserve
     ''' field above. State set on one is not visible through the other.
     ''' </summary>
-    Dim pclsDRAVEVIOForeignExchangeReserve As New clsDRAVEVIOForeignExchangeReserve
+    Dim pclsWMIForeignExchangeReserve As New clsWMIForeignExchangeReserve
 
     ''' <summary>
     ''' Integer defaults to 0 until code assigns it. Any code reading it before then gets 0, not

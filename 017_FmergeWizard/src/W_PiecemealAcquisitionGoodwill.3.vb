@@ -533,7 +533,7 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
             chkBox.Checked = False
 
             clsConnection.gf_BeginTrans()
-            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePrevious_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkBox, Me.Name, False)
+            pclsWMIForeignExchangeReserve.gf_ReversePrevious_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkBox, Me.Name, False)
             With pclsWPiecemealAcquisitionGoodwill
                 .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, _
                                  GoodWillCode, dtpDate, intGoodwillCOACode, numGoodwillAmt, numGoodwillRate, numGoodwillForexAmt, _

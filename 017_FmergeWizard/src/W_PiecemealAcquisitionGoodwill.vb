@@ -22,7 +22,7 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
     Private pclsTrxEntity As New clsTrxEntity
     Private pclsWAcquisitionGoodwill As New clsWAcquisitionGoodwill
     Private pclsTrxEntityTotalShareIssued As New clsTrxEntityTotalShareIssued
-    Private pclsDRAVEVIOForeignExchangeReserve As New clsDRAVEVIOForeignExchangeReserve
+    Private pclsWMIForeignExchangeReserve As New clsWMIForeignExchangeReserve
 
     ''' <summary>
     ''' Each of these starts at 0 and holds its last assigned value for the life of the form. A

@@ -138,8 +138,8 @@ Partial Public Class W_PiecemealAssociatedDisposal
             chkReversal.Checked = False
 
             clsConnection.gf_BeginTrans()
-            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtJournal.Text, cboPeriod, chkReversal, Me.Name, ErrorMesg, False, gsEvent)
-            Dim blnOverWrite As Boolean = pclsDRAVEVIOForeignExchangeReserve.blnGotOverWriteJr
+            pclsWMIForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtJournal.Text, cboPeriod, chkReversal, Me.Name, ErrorMesg, False, gsEvent)
+            Dim blnOverWrite As Boolean = pclsWMIForeignExchangeReserve.blnGotOverWriteJr
             pclsWOCIMinorityShareofProfit.gs_ReversePreviousOCIJournal(chkReversal, cboEntity, cboGroup, cboPeriod, txtOCIEntry.Text, strOCIError, strOCIJournal, dgOCIResult, dgResult, blnOverWrite)
 
             ' The header keeps the investment account and the group's acquisition figure negated

@@ -100,7 +100,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
     Private pclsPeriod As New FMergeBusiness.clsPeriod
     Private pclsTrxEntity As New FMergeBusiness.clsTrxEntity
     Private pclsWProcessAssociate As New FMergeBusiness.clsWProcessAssociate
-    Private pclsDRAVEVIOForeignExchangeReserve As New FMergeBusiness.clsDRAVEVIOForeignExchangeReserve
+    Private pclsWMIForeignExchangeReserve As New FMergeBusiness.clsWMIForeignExchangeReserve
     ''' <summary>
     ''' This is the only business object taken from ValsaNo instead of FMergeBusiness, so
     ''' the form depends on both assemblies.

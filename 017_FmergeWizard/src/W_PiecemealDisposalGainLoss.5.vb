@@ -33,7 +33,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
             ' This reverses journals posted under this form's name for the same group, entity,
             ' date, aggregate code and period, so a rerun does not post them twice. ErrorMesg and
             ' gsEvent set here are passed on to the journal entry form later.
-            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkReversal, Me.Name, ErrorMesg, False, gsEvent)
+            pclsWMIForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkReversal, Me.Name, ErrorMesg, False, gsEvent)
 
 
             ' These stay zero for whichever treatment is not selected, so the unused amounts are

@@ -100,7 +100,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
     Dim pclsPeriod As New FMergeBusiness.clsPeriod
     Dim pclsTrxEntityTotalShareIssued As New FMergeBusiness.clsTrxEntityTotalShareIssued
     Dim pclsWDisposalGainLoss As New FMergeBusiness.clsWDisposalGainLoss
-    Dim pclsDRAVEVIOForeignExchangeReserve As New FMergeBusiness.clsDRAVEVIOForeignExchangeReserve
+    Dim pclsWMIForeignExchangeReserve As New FMergeBusiness.clsWMIForeignExchangeReserve
     ''' <summary>
     ''' Integer field, 0 until assigned.
     ''' </summary>

@@ -56,7 +56,7 @@ Partial Public Class W_PiecemealMinorityInterestDisposal
     Private pclsTrxEntityTotalShareIssued As New FMergeBusiness.clsTrxEntityTotalShareIssued
     Private pclsWPiecemealAcquisitionGoodwill As New FMergeBusiness.clsWPiecemealAcquisitionGoodwill
     Private pclsWDisposalGainLoss As New FMergeBusiness.clsWDisposalGainLoss
-    Private pclsDRAVEVIOForeignExchangeReserve As New FMergeBusiness.clsDRAVEVIOForeignExchangeReserve
+    Private pclsWMIForeignExchangeReserve As New FMergeBusiness.clsWMIForeignExchangeReserve
 
     ''' <summary>
     ''' This grid has no WithEvents, so no Handles clause can name it, and it is not created here.

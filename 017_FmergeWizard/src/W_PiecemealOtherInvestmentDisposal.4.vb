@@ -526,8 +526,8 @@ Partial Public Class W_PiecemealOtherInvestmentDisposal
             chkReversal.Checked = False
 
             clsConnection.gf_BeginTrans()
-            Dim pclsDRAVEVIOForeignExchangeReserve As New clsDRAVEVIOForeignExchangeReserve
-            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkReversal, Me.Name, ErrorMesg, False, gsEvent)
+            Dim pclsWMIForeignExchangeReserve As New clsWMIForeignExchangeReserve
+            pclsWMIForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkReversal, Me.Name, ErrorMesg, False, gsEvent)
             pclsWPiecemealAcquisitionGoodwill.gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numCostDisp, numPercentage, 0, GoodWillCode, dtpDate, _
                                                               0, 0, 0, 0, IsDBNumberNull(numDisposalProceed.Text), 0, 0, 0, numGainLossDisposal, 0, _
                                                               0, txtAggregateCode2.Text, False, "", 0)

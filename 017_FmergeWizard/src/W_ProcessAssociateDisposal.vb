@@ -35,7 +35,7 @@ Partial Public Class W_ProcessAssociateDisposal
     Private pclsWProcessOBTB As New FMergeBusiness.clsWProcessOBTB
     Private pclsJournal As New FMergeBusiness.clsJournalEntry
     Private sStatus As String = ""
-    Private pclsDRAVEVIOForeignExchangeReserve As New FMergeBusiness.clsDRAVEVIOForeignExchangeReserve
+    Private pclsWMIForeignExchangeReserve As New FMergeBusiness.clsWMIForeignExchangeReserve
     Private pclsWProcessAssociate As New FMergeBusiness.clsWProcessAssociate
 
     Private pclsTrxEntity As New FMergeBusiness.clsTrxEntity

@@ -18,7 +18,7 @@ Partial Public Class W_ReMeasureGainLossOthInvPreSubsi
     Private pclsTrxEntityTotalShareIssued As New FMergeBusiness.clsTrxEntityTotalShareIssued
     Private pclsWOCIMinorityShareofProfit As New ValsaNo.clsW_OCIMinorityShareofProfit
     Private pclsWComputationMinorityInterest As New FMergeBusiness.clsWComputationMinorityInterest
-    Private pclsDRAVEVIOForeignExchangeReserve As New FMergeBusiness.clsDRAVEVIOForeignExchangeReserve
+    Private pclsWMIForeignExchangeReserve As New FMergeBusiness.clsWMIForeignExchangeReserve
 #End Region
 
     Public Sub New()

@@ -34,11 +34,11 @@ Partial Public Class W_ReMeasureGainLossOthInvPreSubsi
             ' The reversal runs before BeginTrans, so it is not part of the save transaction.
             ' strGoodwillAs and strReserveAs go to this call and are later passed to the journal
             ' entry screen.
-            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtJournal.Text, cboPeriod, chkResult, Me.Name, strGoodwillAs, False, strReserveAs)
+            pclsWMIForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtJournal.Text, cboPeriod, chkResult, Me.Name, strGoodwillAs, False, strReserveAs)
 
             ' Read right after the journal reversal and handed to the OCI reversal as its last
             ' argument, so these two calls must stay in this order.
-            booCheckPoint = pclsDRAVEVIOForeignExchangeReserve.blnGotOverWriteJr
+            booCheckPoint = pclsWMIForeignExchangeReserve.blnGotOverWriteJr
 
             ' strGoodwillAsRef and strWriteOffAs go to this call and are later passed to the OCI
             ' entry screen.

@@ -38,12 +38,12 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
 
             ' This reversal runs before gf_BeginTrans, so the transaction opened below does not
             ' cover it.
-            pclsDRAVEVIOForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, _
+            pclsWMIForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, _
                                                    txtJournal.Text, cboPeriod, blnGotSubsideryRemeasurement, Me.Name, REPORT_OUT_DIR, False, REPORT_Name)
 
             ' Read right after the journal reversal and passed on, so the OCI reversal acts on
             ' what the first reversal found.
-            blnOutput = pclsDRAVEVIOForeignExchangeReserve.blnGotOverWriteJr
+            blnOutput = pclsWMIForeignExchangeReserve.blnGotOverWriteJr
 
             pclsWOCIMinorityShareofProfit.gs_ReversePreviousOCIJournal(blnGotSubsideryRemeasurement, cboEntity, cboGroup, cboPeriod, _
                                                 txtOCIEntry.Text, REPORT_OUT_DIR_OCI, REPORT_ID, dgOCIResult, dgResult, blnOutput)

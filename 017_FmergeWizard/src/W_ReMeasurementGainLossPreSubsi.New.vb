@@ -17,7 +17,7 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
         pclsTrxEntityTotalShareIssued = New clsTrxEntityTotalShareIssued
         pclsWOCIMinorityShareofProfit = New ValsaNo.clsW_OCIMinorityShareofProfit
         pclsWComputationMinorityInterest = New clsWComputationMinorityInterest
-        pclsDRAVEVIOForeignExchangeReserve = New clsDRAVEVIOForeignExchangeReserve
+        pclsWMIForeignExchangeReserve = New clsWMIForeignExchangeReserve
         InitializeComponent()
     End Sub
 

@@ -46,7 +46,7 @@ Partial Public Class W_ReMeasurementGainLossPreSubsi
     ''' </summary>
     Private pclsWOCIMinorityShareofProfit As ValsaNo.clsW_OCIMinorityShareofProfit
     Private pclsWComputationMinorityInterest As clsWComputationMinorityInterest
-    Private pclsDRAVEVIOForeignExchangeReserve As clsDRAVEVIOForeignExchangeReserve
+    Private pclsWMIForeignExchangeReserve As clsWMIForeignExchangeReserve
     ''' <summary>
     ''' This holds 0 until it is assigned, so a read before assignment returns 0 and does not fail.
     ''' </summary>

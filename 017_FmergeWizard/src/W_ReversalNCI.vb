@@ -6,7 +6,7 @@ Imports FMergeBusiness.clsExtended
 ''' page's Next and Back handlers pick the following page explicitly and set IsCancel.
 ''' </summary>
 Public Class W_ReversalNCI
-    Dim pclsDRAVEVIOForeignExchangeReserve As New FMergeBusiness.clsDRAVEVIOForeignExchangeReserve
+    Dim pclsWMIForeignExchangeReserve As New FMergeBusiness.clsWMIForeignExchangeReserve
     Dim pclsWProcessOBTB As New FMergeBusiness.clsWProcessOBTB
     Dim pclsJournal As New FMergeBusiness.clsJournalEntry
     Dim pclsPeriod As New FMergeBusiness.clsPeriod
@@ -14,7 +14,7 @@ Public Class W_ReversalNCI
     Dim pstrJournalKey As String = ""
 
     Private Sub W_ReversalNCI_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        pclsDRAVEVIOForeignExchangeReserve.gf_IntializeForm(cboGroup, cboEntity, cboPeriod, lblPeriod, cboNCI)
+        pclsWMIForeignExchangeReserve.gf_IntializeForm(cboGroup, cboEntity, cboPeriod, lblPeriod, cboNCI)
         pclsJournal.gf_RetrieveRecord(dtpDate)
 
         txtAggregateCode2.Text = "Disp of Subsi - Reversal of NCI"
@@ -44,12 +44,12 @@ Public Class W_ReversalNCI
         With cboPeriod.frmLookUpDGV.dgvLookUp
             ' The period lookup's columns depend on pgTransactionYearType: "Year", "Quarter", or
             ' per-period for any other value.
-            If pclsDRAVEVIOForeignExchangeReserve.pgTransactionYearType = "Year" Then
+            If pclsWMIForeignExchangeReserve.pgTransactionYearType = "Year" Then
                 .Columns("Fin_Period_Code").Visible = False
                 .Columns("Fin_Year_Code").Visible = False
                 .Columns("FiscalYear").HeaderText = "Financial Year"
                 .Columns("FiscalYear").Width = 105
-            ElseIf pclsDRAVEVIOForeignExchangeReserve.pgTransactionYearType = "Quarter" Then
+            ElseIf pclsWMIForeignExchangeReserve.pgTransactionYearType = "Quarter" Then
                 .Columns("Fin_Period_Code").Visible = False
                 .Columns("Fin_Quater_Code").HeaderText = "Financial Quarter"
             Else

@@ -9,7 +9,7 @@ Imports FMergeBusiness
 ''' journal line into the entry grid. The overrides below exist only because the base class requires
 ''' them.
 ''' </summary>
-Public Class clsDRAVEVIOForex
+Public Class clsWMIForex
     Inherits FMergeBusiness.clsData
 
     ''' <summary>

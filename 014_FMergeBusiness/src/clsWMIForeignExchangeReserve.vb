@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports DrateTix
 
 
-Public Class clsDRAVEVIOForeignExchangeReserve
+Public Class clsWMIForeignExchangeReserve
     Inherits clsWProcessAssociate
     Dim pclsChartOfAccount As New clsCOA_LevelFour
     Dim pclsWMinorityInterestShareofProfit As New clsWMinorityInterestShareofProfit
