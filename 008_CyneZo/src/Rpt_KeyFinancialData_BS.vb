@@ -279,7 +279,7 @@ Public Class Rpt_KeyFinancialData_BS
         Dim objRad As RadioButton = CType(sender, RadioButton)
         ' Runs before the Checked test, so the lookup goes back to financial-period querying
         ' whether the button was checked or unchecked.
-        cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal ' Fix the issue of filtering is not working on the Fin Period - SRF (680)
+        cboFromPeriod.QuerryType = DrateTix.FMerge_LookUp.intQuerryType.Normal ' Normal query type, so that filtering works on the financial period
         If objRad.Checked Then
             clsExtended.gf_retrieveLookUpPeriod(cboFromPeriod, "")
             ' The label text comes from the configured transaction year type rather than a fixed

@@ -40,7 +40,6 @@ Partial Public Class W_Goodwill
 
     Private Sub cboPeriod_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboPeriod.DataCompleteBinding
         'Description: Set format of look up.
-        'Issue: Cross Reference - DP005, ON025
         With cboPeriod.frmLookUpDGV.dgvLookUp
             ' The columns shown depend on the transaction year type. Any value other than "Year"
             ' or "Quarter" gets the period layout.
@@ -64,14 +63,12 @@ Partial Public Class W_Goodwill
     Private Sub cboPeriod_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboPeriod.Validating
         'Purpose: To retrieve information of end date (key-in).
         'Description: Date Picker
-        'Issues: Cross Reference - ON020, DP010, DP022
         If cboPeriod.Text("Fin_Period_Code") = "" Then Exit Sub
         dtpDate.Value = pclsPeriod.gf_RetrieveRecord(cboPeriod.Text("Fin_Period_Code"), "EndDate")
     End Sub
 
     Private Sub cboEntity_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboEntity.TextChanged
         'Purpose: To clear holding company name
-        'Description: ON018
         cboGroup.Text = ""
     End Sub
 
