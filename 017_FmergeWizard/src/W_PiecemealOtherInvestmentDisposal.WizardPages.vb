@@ -301,25 +301,25 @@ Partial Public Class W_PiecemealOtherInvestmentDisposal
     Private Sub WizardAcquisitionI_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardAcquisitionI.CloseFromNext
         '--For Acquisition
         Dim nControl As Integer
-        Dim flag As Integer
+        Dim intTickedRows As Integer
         Try
             ErrorProvider.Clear()
 
             '--For Acquisition
-            flag = 0
+            intTickedRows = 0
             With dgAcquisitionI
                 For nControl = 0 To .Rows.Count - 1
                     ' Cells that were never ticked hold Nothing and are skipped before the True
                     ' test. Only rows explicitly set to True are counted.
                     If Not (.Rows(nControl).Cells("Select").Value = Nothing) Then
                         If .Rows(nControl).Cells("Select").Value = True Then
-                            flag = flag + 1
+                            intTickedRows = intTickedRows + 1
                         End If
                     End If
                 Next
             End With
 
-            If flag = 0 Then
+            If intTickedRows = 0 Then
                 ErrorProvider.SetError(dgAcquisitionI, resourcesError.GetString("ChooseProcessType"))
                 WizardAcquisitionI.IsValidating = False
             Else
@@ -384,24 +384,24 @@ Partial Public Class W_PiecemealOtherInvestmentDisposal
     ''' </summary>
     Private Sub WizardJournalDispI_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardJournalDispI.CloseFromNext
         Dim nControl As Integer
-        Dim flag As Integer
+        Dim intTickedRows As Integer
 
         Try
             ErrorProvider.Clear()
 
             'For Journal
-            flag = 0
+            intTickedRows = 0
             With dgJournalI
                 For nControl = 0 To .Rows.Count - 1
                     If Not (.Rows(nControl).Cells("Select").Value = Nothing) Then
                         If .Rows(nControl).Cells("Select").Value = True Then
-                            flag = flag + 1
+                            intTickedRows = intTickedRows + 1
                         End If
                     End If
                 Next
             End With
 
-            If flag = 0 Then
+            If intTickedRows = 0 Then
                 ErrorProvider.SetError(dgJournalI, resourcesError.GetString("ChooseProcessType"))
                 WizardJournalDispI.IsValidating = False
             Else
