@@ -1,4 +1,0 @@
-Partial Public Class Trx_GoodwillScheduleMain
-    Inherits bsForm
-
-End Class
