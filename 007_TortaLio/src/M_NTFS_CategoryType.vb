@@ -18,7 +18,7 @@ Public Class M_NTFS_CategoryType
             Call .gf_SetMaxlength(Me, "M_Notes_CategoryType", Nothing)
             Call .gf_IntializeForm(Me.dgvSummary)
         End With
-        mblnDirty = 0
+        mblnDirty = FMergeBusiness.clsData.Modified.No
     End Sub
 
     Private Sub M_NTFS_CategoryType_Shown(ByVal sender As Object, _
@@ -46,7 +46,7 @@ Public Class M_NTFS_CategoryType
         tabInfomation.SelectTab("tabpDetails")
         txtMainCategoryCode.Focus()
         ' Clearing the boxes sets the dirty flag through DataTextChanged, so it is reset here.
-        mblnDirty = 0
+        mblnDirty = FMergeBusiness.clsData.Modified.No
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click
@@ -65,7 +65,7 @@ Public Class M_NTFS_CategoryType
 
                 sFinCategoryTypeCode = ""
                 iDeleteDirty = 0
-                mblnDirty = 0
+                mblnDirty = FMergeBusiness.clsData.Modified.No
                 tabInfomation.SelectTab("tabpSummary")
             End If
 
@@ -85,7 +85,7 @@ Public Class M_NTFS_CategoryType
 
             'save data
             .gf_SaveRecord(sFinCategoryTypeCode, txtMainCategoryCode, txtDescription, Me.Name)
-            mblnDirty = 0
+            mblnDirty = FMergeBusiness.clsData.Modified.No
             Me.Close()
         End With
     End Sub
@@ -107,7 +107,7 @@ Public Class M_NTFS_CategoryType
             sFinCategoryTypeCode = ""
             iDeleteDirty = 0
             txtMainCategoryCode.Focus()
-            mblnDirty = 0
+            mblnDirty = FMergeBusiness.clsData.Modified.No
         End With
     End Sub
 
@@ -121,7 +121,7 @@ Public Class M_NTFS_CategoryType
             ' pass.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         ElseIf dlgClose = Windows.Forms.DialogResult.No Then
-            mblnDirty = 0
+            mblnDirty = FMergeBusiness.clsData.Modified.No
         End If
         iClickTime = 0
     End Sub
@@ -193,7 +193,7 @@ Public Class M_NTFS_CategoryType
 
                 ' Reset after loading, since any text change sets the flag through
                 ' DataTextChanged.
-                mblnDirty = 0
+                mblnDirty = FMergeBusiness.clsData.Modified.No
                 ' The row index moves only after a successful load; an exception is reported and
                 ' leaves the position unchanged.
                 iCurRow -= 1
@@ -215,7 +215,7 @@ Public Class M_NTFS_CategoryType
                 'retrieve data on form
                 Call RetrieveFormData()
 
-                mblnDirty = 0
+                mblnDirty = FMergeBusiness.clsData.Modified.No
                 iCurRow += 1
             End If
         Catch ex As Exception
@@ -226,7 +226,7 @@ Public Class M_NTFS_CategoryType
     Private Sub DataTextChanged(ByVal sender As Object, _
                                 ByVal e As System.EventArgs) Handles txtMainCategoryCode.TextChanged, _
                                                   txtDescription.TextChanged
-        mblnDirty = 1
+        mblnDirty = FMergeBusiness.clsData.Modified.Yes
         ErrorProvider.Clear()
     End Sub
 
@@ -248,7 +248,7 @@ Public Class M_NTFS_CategoryType
         ' Marks that a record was opened; it is passed to the delete prompt and reset when the
         ' summary tab is shown again.
         iDeleteDirty = 1
-        mblnDirty = 0
+        mblnDirty = FMergeBusiness.clsData.Modified.No
     End Sub
 
     Private Sub RetrieveFormData()
@@ -261,7 +261,7 @@ Public Class M_NTFS_CategoryType
             ' Reloading the grid drops the user's filter, so it is applied again below.
             pclsMNotesCategoryType.gf_IntializeForm(Me.dgvSummary)
             ErrorProvider.Clear()
-            mblnDirty = 0
+            mblnDirty = FMergeBusiness.clsData.Modified.No
             iDeleteDirty = 0
 
             ' An empty label or the dotted placeholder means no filter was set.
@@ -286,7 +286,7 @@ Public Class M_NTFS_CategoryType
             Next
         Else
             txtMainCategoryCode.Focus()
-            mblnDirty = 0
+            mblnDirty = FMergeBusiness.clsData.Modified.No
             lFilter = dgvSummary.lblFilter.Text
         End If
     End Sub
@@ -303,7 +303,7 @@ Public Class M_NTFS_CategoryType
         Else
             pclsMNotesCategoryType.gf_ClearForm(Me)
             pclsMNotesCategoryType.gf_IntializeForm(Me.dgvSummary)
-            mblnDirty = 0
+            mblnDirty = FMergeBusiness.clsData.Modified.No
         End If
     End Sub
 End Class

@@ -97,7 +97,7 @@ Public Class M_NTFS_ConversionSubTranx
     End Sub
 
     Private Sub cboMainCategory_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboMainCategory.TextChanged
-        mblnDirty = 1
+        mblnDirty = clsData.Modified.Yes
         ErrorProvider.Clear()
         If cboMainCategory.Text.Trim = "" Then
             Call pf_ClearForm()

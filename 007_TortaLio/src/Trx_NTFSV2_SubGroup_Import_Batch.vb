@@ -51,7 +51,7 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
 
         ' Setting txtImportLocation.Text above raises TextChanged, which sets mblnDirty to 1 when
         ' the text is not empty; this resets it so a freshly opened form counts as unchanged.
-        mblnDirty = 0
+        mblnDirty = clsData.Modified.No
         strTab = "NTFSTrans"
 
         ' A user without view rights for NTFSTrans sees the form close straight after loading.
@@ -117,7 +117,7 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
 
                                     ' mblnDirty is reset after clearForm, because clearForm sets
                                     ' txtImportLocation.Text and that marks the form dirty.
-                                    mblnDirty = 0
+                                    mblnDirty = clsData.Modified.No
                                 End If
                             End If
 
@@ -314,7 +314,7 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
 
                             ' This must come after clearForm for the same reason: resetting the
                             ' import location sets mblnDirty to 1.
-                            mblnDirty = 0
+                            mblnDirty = clsData.Modified.No
 
 
                         End If
@@ -344,7 +344,7 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
                             ' The grid rows are kept so they can be saved under the new name.
                             blnCopy = True
                             cboBatch.Text = ""
-                            mblnDirty = 0
+                            mblnDirty = clsData.Modified.No
                             sBatchName = ""
                         End If
 
@@ -395,9 +395,9 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
             pclsTrxNTFSV2SubGroupImportBatch.gf_IntializeForm(Me.dgvDetails, Me.cboPeriod)
 
             If blnOldDirtyBox Then
-                mblnDirty = 1
+                mblnDirty = clsData.Modified.Yes
             Else
-                mblnDirty = 0
+                mblnDirty = clsData.Modified.No
             End If
         End If
     End Sub
@@ -423,7 +423,7 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
 
                 With pclsTrxNTFSV2SubGroupImportBatch
 
-                    If mblnDirty = 0 Then
+                    If mblnDirty = clsData.Modified.No Then
                         blnRetrieve = True
                     Else
                         If Not sBatchName = "" Then
@@ -499,9 +499,9 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
                                 ' The blnClearForm value left by the retrieve decides whether the
                                 ' loaded batch starts as unchanged.
                                 If blnClearForm Then
-                                    mblnDirty = 0
+                                    mblnDirty = clsData.Modified.No
                                 Else
-                                    mblnDirty = 1
+                                    mblnDirty = clsData.Modified.Yes
                                 End If
                                 Me.dgvDetails.ResumeLayout()
                                 Me.dgvDetails.Visible = True
@@ -517,13 +517,13 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
                             ' A name that does not retrieve a stored batch counts as a new batch
                             ' and marks the form dirty.
                             If Me.cboBatch.Text.Trim <> sBatchName Then
-                                mblnDirty = 1
+                                mblnDirty = clsData.Modified.Yes
                             End If
 
                         End If
                     Else
                         If Me.cboBatch.Text.Trim <> "" Then
-                            mblnDirty = 1
+                            mblnDirty = clsData.Modified.Yes
                         End If
 
                     End If
@@ -550,7 +550,7 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
     Private Sub dgvDetailss_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetails.CellValueChanged
         ' A value change made while no cell is selected does not mark the form dirty.
         If Me.dgvDetails.SelectedCells.Count > 0 Then
-            mblnDirty = 1
+            mblnDirty = clsData.Modified.Yes
         End If
     End Sub
 
@@ -633,7 +633,7 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
         ' An empty location does not mark the form dirty.
         If Me.txtImportLocation.Text = "" Then Exit Sub
 
-        mblnDirty = 1
+        mblnDirty = clsData.Modified.Yes
     End Sub
 #End Region
 
@@ -650,7 +650,7 @@ Public Class Trx_NTFSV2_SubGroup_Import_Batch
             Else
                 Me.ChkAll.Checked = False
             End If
-            mblnDirty = 1
+            mblnDirty = clsData.Modified.Yes
         Catch ex As Exception
 
         End Try

@@ -221,7 +221,7 @@ Public Class M_AdditionalSegmentDescription
     End Sub
 
     Private Sub DataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDescription.TextChanged, txtCode.TextChanged, cboHeader.TextChanged, cboTypeOfAccount.TextChanged
-        mblnDirty = 1
+        mblnDirty = clsData.Modified.Yes
         ' Any edit clears the error marks left by the last validation.
         fMdiForm.ErrorProvider.Clear()
     End Sub
@@ -238,7 +238,7 @@ Public Class M_AdditionalSegmentDescription
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsMAdditionalSegmentDescription.gf_ClearForm(Me)
-                mblnDirty = 0
+                mblnDirty = clsData.Modified.No
             End If
         End If
     End Sub
@@ -248,7 +248,7 @@ Public Class M_AdditionalSegmentDescription
         If tabInfomation.SelectedIndex = 0 Then
             pclsMAdditionalSegmentDescription.gf_ClearForm(Me)
             fMdiForm.ErrorProvider.Clear()
-            mblnDirty = 0
+            mblnDirty = clsData.Modified.No
             DeleteDirty = 0
         Else
             txtCode.Focus()

@@ -30,7 +30,7 @@ Public Class M_COA_LevelThree
         pclsCOALevelThree.gf_SetMaxlength(Me, "M_COA_LevelThree")
         pclsCOALevelThree.gf_IntializeForm(Me.dgvSummary, Me.cboLevel2AccountCode, Me.txtAccountCode)
 
-        mblnDirty = 0
+        mblnDirty = Modified.No
         sCOALevelTwoCode = ""
         sFinCOALevelTwoCode = "0"
 
@@ -86,7 +86,7 @@ Public Class M_COA_LevelThree
         ' values together.
         sFinCOALevelTwoCode = "0"
         Me.cboLevel2AccountCode.Focus()
-        mblnDirty = 0
+        mblnDirty = Modified.No
 
     End Sub
 
@@ -109,7 +109,7 @@ Public Class M_COA_LevelThree
                         sCOALevelTwoCode = ""
                         sFinCOALevelTwoCode = "0"
                         DeleteDirty = 0
-                        mblnDirty = 0
+                        mblnDirty = Modified.No
                         Me.tabInfomation.SelectTab("tabpSummary")
 
                     Else
@@ -129,7 +129,7 @@ Public Class M_COA_LevelThree
                     ' The full code is saved as prefix plus entered digits, the reverse of the
                     ' split in RetrieveFormData.
                     .gf_SaveRecord(sFinCode, Me.txtDescription.Text, Me.cboLevel2AccountCode.Text("Fin_COA_LevelTwo_Code"), Me.txtDisableAccountCode.Text & Me.txtAccountCode.Text(), Me.Name)
-                    mblnDirty = 0
+                    mblnDirty = Modified.No
                     Me.Close()
                 End If
             End If
@@ -158,7 +158,7 @@ Public Class M_COA_LevelThree
                         Me.txtAccountCode.Text = ""
                     End If
 
-                    mblnDirty = 0
+                    mblnDirty = Modified.No
                 End If
 
             End If
@@ -177,7 +177,7 @@ Public Class M_COA_LevelThree
             ' The form closes only if security and validation pass inside the save routine.
             Call tlbBsForm_ToolBarbtnSaveNClose_Click()
         ElseIf dlgClose = DialogResult.No Then
-            mblnDirty = 0
+            mblnDirty = Modified.No
         End If
 
         ClickTime = 0
@@ -248,7 +248,7 @@ Public Class M_COA_LevelThree
                     sFinCode = ""
                     DeleteDirty = 0
                     Me.txtAccountCode.Text = ""
-                    mblnDirty = 0
+                    mblnDirty = Modified.No
                     Me.txtAccountCode.Focus()
 
                 End If
@@ -261,7 +261,7 @@ Public Class M_COA_LevelThree
     ''' </summary>
     Private Sub DataTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtAccountCode.TextChanged, cboLevel2AccountCode.TextChanged, txtDescription.TextChanged
         'on data changed
-        mblnDirty = 1
+        mblnDirty = Modified.Yes
         fMdiForm.ErrorProvider.Clear()
     End Sub
 
@@ -282,7 +282,7 @@ Public Class M_COA_LevelThree
         ' This marks a loaded record for the delete prompt. It is reset when the user returns to
         ' the summary tab.
         DeleteDirty = 1
-        mblnDirty = 0
+        mblnDirty = Modified.No
 
     End Sub
 
@@ -330,7 +330,7 @@ Public Class M_COA_LevelThree
                 sFinCopyCode = ""
                 RetrieveFormData(sFinCode)
 
-                mblnDirty = 0
+                mblnDirty = Modified.No
                 iCurRow = iCurRow - 1
 
             End If
@@ -353,7 +353,7 @@ Public Class M_COA_LevelThree
                 sFinCopyCode = ""
                 RetrieveFormData(sFinCode)
 
-                mblnDirty = 0
+                mblnDirty = Modified.No
                 iCurRow = iCurRow + 1
 
             End If
@@ -376,7 +376,7 @@ Public Class M_COA_LevelThree
         sCOALevelTwoCode = ""
         sFinCOALevelTwoCode = "0"
         DeleteDirty = 0
-        mblnDirty = 0
+        mblnDirty = Modified.No
         gclsError.gf_ErrorHandler(ex)
     End Sub
 
@@ -386,7 +386,7 @@ Public Class M_COA_LevelThree
         If tabInfomation.SelectedIndex = 0 Then
             pclsCOALevelThree.gf_ClearForm(Me)
             fMdiForm.ErrorProvider.Clear()
-            mblnDirty = 0
+            mblnDirty = Modified.No
             DeleteDirty = 0
             sFinCode = ""
             sFinCopyCode = ""
@@ -394,7 +394,7 @@ Public Class M_COA_LevelThree
             sFinCOALevelTwoCode = "0"
         Else
             Me.cboLevel2AccountCode.Focus()
-            mblnDirty = 0
+            mblnDirty = Modified.No
         End If
     End Sub
 
@@ -408,7 +408,7 @@ Public Class M_COA_LevelThree
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 pclsCOALevelThree.gf_ClearForm(Me)
-                mblnDirty = 0
+                mblnDirty = Modified.No
             End If
         End If
 

@@ -19,7 +19,7 @@ Partial Public Class M_EntityReference
             .gf_IntializeForm(Me.dgvSummary, txtCode, txtShortDescription, dgvRegion, dgvCountry, dgvBusinessType, cboDefaultCustLoc, cboDefaultCustAssets, cboDefaultBusiness, cboCurrency)
         End With
         ' The form starts clean, since initialization fills the grids and combos.
-        mblnDirty = 0
+        mblnDirty = FMergeBusiness.clsData.Modified.No
         chkLockUnselectVisibility(False)
 
     End Sub
@@ -52,7 +52,7 @@ Partial Public Class M_EntityReference
         pclsMEntityReference.gf_IntializeForm(dgvSummary, txtCode, txtShortDescription, dgvRegion, dgvCountry, dgvBusinessType, cboDefaultCustLoc, cboDefaultCustAssets, cboDefaultBusiness, cboCurrency)
         ClearForm()
         tabInfomation.SelectTab("tabpDetails")
-        mblnDirty = 0
+        mblnDirty = FMergeBusiness.clsData.Modified.No
         chkLockUnselectVisibility(False)
 
     End Sub
@@ -89,7 +89,7 @@ Partial Public Class M_EntityReference
         iDeleteDirty = 1
         ' The dirty flag is reset after loading, because filling the segment grids raises
         ' CellValueChanged and would otherwise mark a freshly opened record as changed.
-        mblnDirty = 0
+        mblnDirty = FMergeBusiness.clsData.Modified.No
         ' The lock-unselect checkboxes are shown only when an existing record is open. Add,
         ' save-and-new and delete hide them again.
         chkLockUnselectVisibility(True)
@@ -132,7 +132,7 @@ Partial Public Class M_EntityReference
     ''' validation.
     ''' </summary>
     Private Sub DetailTabDgv_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvBusinessType.CellValueChanged, dgvRegion.CellValueChanged, dgvCountry.CellValueChanged
-        mblnDirty = 1
+        mblnDirty = FMergeBusiness.clsData.Modified.Yes
     End Sub
 #End Region
 
@@ -159,7 +159,7 @@ Partial Public Class M_EntityReference
                     sFinCode = ""
                     iDeleteDirty = 0
                     txtCode.Focus()
-                    mblnDirty = 0
+                    mblnDirty = FMergeBusiness.clsData.Modified.No
                 End If
             End If
         End With
@@ -175,7 +175,7 @@ Partial Public Class M_EntityReference
                     pclsMEntityReference.gf_SaveRecord(sFinCode, IsDBStrNull(txtCode.Text), IsDBStrNull(txtDescription.Text), IsDBStrNull(txtShortDescription.Text), Me.dgvRegion, Me.dgvCountry, Me.dgvBusinessType, Me.cboDefaultCustLoc, Me.cboDefaultCustAssets, Me.cboDefaultBusiness, Me.cboCustomerLocation, Me.cboCustomerAssets, Me.cboBusinessSegment, Me.cboCurrency, Me.rbtnMovementRate, Me.rbtnYTDRate, Me.Name)
 
                     ' Close the form
-                    mblnDirty = 0
+                    mblnDirty = FMergeBusiness.clsData.Modified.No
                     Me.Close()
                 End If
             End If
@@ -200,7 +200,7 @@ Partial Public Class M_EntityReference
                             iDeleteDirty = 0
                             ClearForm()
                             chkLockUnselectVisibility(False)
-                            mblnDirty = 0
+                            mblnDirty = FMergeBusiness.clsData.Modified.No
                             ' The summary tab is shown because the deleted record can no longer be
                             ' edited.
                             tabInfomation.SelectTab("tabpSummary")
@@ -224,7 +224,7 @@ Partial Public Class M_EntityReference
         ElseIf closeResult = DialogResult.No Then
             ' gf_ClearForm and the dirty reset run only when the user chose not to save.
             pclsMEntityReference.gf_ClearForm(Me)
-            mblnDirty = 0
+            mblnDirty = FMergeBusiness.clsData.Modified.No
         End If
         iClickTime = 0
 

@@ -991,7 +991,7 @@ Public Class M_FinancialSetup
 
         ' This runs for changes made in code too, which is why loading and navigation reset
         ' mblnDirty afterwards.
-        mblnDirty = 1
+        mblnDirty = FMergeBusiness.clsData.Modified.Yes
         fMdiForm.ErrorProvider.Clear()
     End Sub
 

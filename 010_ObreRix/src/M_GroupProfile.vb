@@ -60,7 +60,7 @@ Public Class M_GroupProfile
         txtGroupName.Focus()
         ' Filling the controls above raises the change handlers, which mark the form dirty.
         ' Resetting here means only user edits count.
-        mblnDirty = 0
+        mblnDirty = FMergeBusiness.clsData.Modified.No
     End Sub
 
 
@@ -169,7 +169,7 @@ Public Class M_GroupProfile
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         Else
             Me.Close()
-            mblnDirty = 0
+            mblnDirty = FMergeBusiness.clsData.Modified.No
         End If
     End Sub
 
@@ -194,7 +194,7 @@ Public Class M_GroupProfile
                             '****Restart Form****
                             .gs_UpdateM_SystemSetting(False, 1)
                             Application.Restart()
-                            mblnDirty = 0
+                            mblnDirty = FMergeBusiness.clsData.Modified.No
                         End If
                     End If
                     frmPasswordVerification.Dispose()

@@ -94,7 +94,7 @@ Public Class M_GroupProfile_CFProfDiscOps
                 If blnValChk = True Then
                     blnSaved = .gf_SaveRecord(dgvDetails, Me.Name)
                     If blnSaved = True Then
-                        mblnDirty = 0
+                        mblnDirty = Modified.No
                         Me.Close()
                     End If
                 End If
@@ -108,7 +108,7 @@ Public Class M_GroupProfile_CFProfDiscOps
             ' before closing.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         Else
-            mblnDirty = 0
+            mblnDirty = Modified.No
             Me.Close()
         End If
     End Sub

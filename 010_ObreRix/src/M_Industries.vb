@@ -76,7 +76,7 @@ Public Class M_Industries
         txtIndustryCode.Focus()
 
         'Sets form as not modified
-        mblnDirty = 0
+        mblnDirty = clsData.Modified.No
 
     End Sub
 
@@ -106,7 +106,7 @@ Public Class M_Industries
 
                     End If
                     'Sets form as not modified
-                    mblnDirty = 0
+                    mblnDirty = clsData.Modified.No
 
                     'Sets focus on summary tab
                     tabInfomation.SelectTab("tabpSummary")
@@ -127,7 +127,7 @@ Public Class M_Industries
                     .gf_SaveRecord(sFinCode, txtIndustryCode.Text, txtDescription.Text, Me.Name)
 
                     'Sets form as not modified
-                    mblnDirty = 0
+                    mblnDirty = clsData.Modified.No
                     ' Closes only after the record is saved.
                     Me.Close()
                 Else
@@ -161,7 +161,7 @@ Public Class M_Industries
                     txtIndustryCode.Focus()
 
                     'Sets form as not modified
-                    mblnDirty = 0
+                    mblnDirty = clsData.Modified.No
                 Else
                     Exit Sub
 
@@ -184,7 +184,7 @@ Public Class M_Industries
             Me.tlbBsForm_ToolBarbtnSaveNClose_Click()
         ElseIf iResult = Windows.Forms.DialogResult.No Then
             ' Cleared only when the changes are discarded; Cancel or a failed save keeps them.
-            mblnDirty = 0
+            mblnDirty = clsData.Modified.No
         End If
         ' Lets tabpDetails_Leave prompt again.
         ClickTime = 0
@@ -262,7 +262,7 @@ Public Class M_Industries
                 sFinCode = sRowCode
                 ' Reset after loading, because setting the text boxes fires DataTextChanged, which
                 ' marks the form modified.
-                mblnDirty = 0
+                mblnDirty = clsData.Modified.No
                 ' The row index moves only after the load succeeds; any exception is reported and
                 ' leaves the current row unchanged.
                 iCurRow -= 1
@@ -281,7 +281,7 @@ Public Class M_Industries
                 Dim sRowCode As String = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
                 RetrieveFormData(sRowCode)
                 sFinCode = sRowCode
-                mblnDirty = 0
+                mblnDirty = clsData.Modified.No
                 iCurRow += 1
             End If
         Catch ex As Exception
@@ -292,7 +292,7 @@ Public Class M_Industries
     'Marks form as modified when input changes
     Private Sub DataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDescription.TextChanged, _
     txtIndustryCode.TextChanged
-        mblnDirty = 1
+        mblnDirty = clsData.Modified.Yes
         ' Any edit clears earlier validation errors.
         fMdiForm.ErrorProvider.Clear()
     End Sub
@@ -316,7 +316,7 @@ Public Class M_Industries
         'Sets form as not modified
         DeleteDirty = 1
         ' Reset last, since loading the record fires DataTextChanged.
-        mblnDirty = 0
+        mblnDirty = clsData.Modified.No
     End Sub
 
     Private Sub RetrieveFormData(ByVal sFinCode As String)
@@ -348,12 +348,12 @@ Public Class M_Industries
             pclsIndustry.gf_ClearForm(Me)
             fMdiForm.ErrorProvider.Clear()
             ' Set after clearing, in case clearing fired DataTextChanged.
-            mblnDirty = 0
+            mblnDirty = clsData.Modified.No
             ' No record is loaded on the summary tab; DeleteDirty is passed to the delete
             ' confirmation.
             DeleteDirty = 0
         Else
-            mblnDirty = 0
+            mblnDirty = clsData.Modified.No
             txtIndustryCode.Focus()
         End If
     End Sub
@@ -372,7 +372,7 @@ Public Class M_Industries
             Else
                 'Clears form
                 pclsIndustry.gf_ClearForm(Me)
-                mblnDirty = 0
+                mblnDirty = clsData.Modified.No
             End If
         End If
 

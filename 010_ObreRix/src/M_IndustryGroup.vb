@@ -38,7 +38,7 @@ Public Class M_IndustryGroup
             .gf_SetMaxlength(Me, "M_IndustryGroup_Main", Nothing)
             .gf_IntializeForm(dgvSummary, dgvSelectIndustry, txtIndustryGroupCode)
         End With
-        mblnDirty = 0
+        mblnDirty = clsData.Modified.No
 
     End Sub
 
@@ -55,7 +55,7 @@ Public Class M_IndustryGroup
         ClearForm()
         tabInfomation.SelectTab("tabpDetails")
         txtIndustryGroupCode.Focus()
-        mblnDirty = 0
+        mblnDirty = clsData.Modified.No
     End Sub
 
     Private Sub tlbBsForm_ToolBarbtnDelete_Click() Handles tlbBsForm.ToolBarbtnDelete_Click
@@ -73,7 +73,7 @@ Public Class M_IndustryGroup
                         gclsError.gf_ErrorHandler("IndustrySubGroupInUsed", vbOKOnly, vbCritical, False)
                         Exit Sub
                     End If
-                    mblnDirty = 0
+                    mblnDirty = clsData.Modified.No
                     tabInfomation.SelectTab("tabpSummary")
                 End If
             End If
@@ -86,7 +86,7 @@ Public Class M_IndustryGroup
             If .gf_ValidateUserSecurities(True) Then
                 If .gf_Validate(fMdiForm.ErrorProvider, txtIndustryGroupCode, txtDescription, dgvSelectIndustry, sFinCode) Then
                     .gf_SaveRecord(dgvSelectIndustry, sFinCode, txtIndustryGroupCode.Text, txtDescription.Text, Me.Name)
-                    mblnDirty = 0
+                    mblnDirty = clsData.Modified.No
                     Me.Close()
                 End If
             End If
@@ -103,7 +103,7 @@ Public Class M_IndustryGroup
                     sFinCode = ""
                     DeleteDirty = 0
                     txtIndustryGroupCode.Focus()
-                    mblnDirty = 0
+                    mblnDirty = clsData.Modified.No
                 End If
             End If
         End With
@@ -116,7 +116,7 @@ Public Class M_IndustryGroup
         If iResult = vbYes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         ElseIf iResult = vbNo Then
-            mblnDirty = 0
+            mblnDirty = clsData.Modified.No
         End If
         ClickTime = 0
     End Sub
@@ -168,7 +168,7 @@ Public Class M_IndustryGroup
                 sNewCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value
                 RetrieveFormData(sNewCode)
                 sFinCode = sNewCode
-                mblnDirty = 0
+                mblnDirty = clsData.Modified.No
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
@@ -185,7 +185,7 @@ Public Class M_IndustryGroup
                 sNewCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
                 RetrieveFormData(sNewCode)
                 sFinCode = sNewCode
-                mblnDirty = 0
+                mblnDirty = clsData.Modified.No
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
@@ -201,7 +201,7 @@ Public Class M_IndustryGroup
         gclsError.gf_ErrorHandler(ex)
         Try
             RetrieveFormData(sFinCode)
-            mblnDirty = 0
+            mblnDirty = clsData.Modified.No
         Catch
         End Try
     End Sub
@@ -210,13 +210,13 @@ Public Class M_IndustryGroup
     ''' Any edit to the code or description marks the form as edited and clears the error icons.
     ''' </summary>
     Private Sub DataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDescription.TextChanged, txtIndustryGroupCode.TextChanged
-        mblnDirty = 1
+        mblnDirty = clsData.Modified.Yes
         fMdiForm.ErrorProvider.Clear()
     End Sub
 
 
     Private Sub dgvSelectIndustry_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvSelectIndustry.CellValueChanged
-        mblnDirty = 1
+        mblnDirty = clsData.Modified.Yes
     End Sub
 
     Private Sub dgvSummary_DoubleClick() Handles dgvSummary.DGV_Ext_CellDoubleClick
@@ -228,7 +228,7 @@ Public Class M_IndustryGroup
         RetrieveFormData(sFinCode)
         txtIndustryGroupCode.Focus()
         DeleteDirty = 1
-        mblnDirty = 0
+        mblnDirty = clsData.Modified.No
     End Sub
 
     Private Sub RetrieveFormData(ByVal sFinCode As String)
@@ -290,11 +290,11 @@ Public Class M_IndustryGroup
             pclsIndustryGroup.RetrieveIndustries(dgvSelectIndustry, "New", "")
 
             fMdiForm.ErrorProvider.Clear()
-            mblnDirty = 0
+            mblnDirty = clsData.Modified.No
             DeleteDirty = 0
         Else
             txtIndustryGroupCode.Focus()
-            mblnDirty = 0
+            mblnDirty = clsData.Modified.No
         End If
     End Sub
 
@@ -308,7 +308,7 @@ Public Class M_IndustryGroup
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
                 ClearForm()
-                mblnDirty = 0
+                mblnDirty = clsData.Modified.No
             End If
         End If
     End Sub

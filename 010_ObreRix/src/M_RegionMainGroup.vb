@@ -42,7 +42,7 @@ Public Class M_RegionMainGroup
         pclsRegionMainGroup.gf_IntializeForm(dgvSummary, dgvSelectRegion, txtRegionCode, chkShowAll, IIf(rbtnCustLocation.Checked = True, "CL", "CA"), IIf(rbtnSCustLoc.Checked = True, "CL", "CA"))
         ' Initialising fills controls and raises the change handlers, so the form starts clean
         ' only if this comes last.
-        mblnDirty = 0
+        mblnDirty = Modified.No
     End Sub
 
     Private Sub M_RegionMainGroup_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
@@ -77,7 +77,7 @@ Public Class M_RegionMainGroup
         ' reload the subgroup grid for the new type.
         Call rbtnCustAssets_Click(Nothing, Nothing)
         '   Set mblnDirty as 0 to indicate no action or change has taken place
-        mblnDirty = 0
+        mblnDirty = Modified.No
     End Sub
 
     '   Double Click on Datagrid to bring up record
@@ -98,13 +98,13 @@ Public Class M_RegionMainGroup
         txtRegionCode.Focus()
 
         '   Set mblnDirty as 0 to indicate no action or change has taken place
-        mblnDirty = 0
+        mblnDirty = Modified.No
     End Sub
 
     Private Sub dgvSelectRegion_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvSelectRegion.CellValueChanged
         ' Ticking a subgroup counts as an edit. ClearForm and the retrieve routine also trigger
         ' this.
-        mblnDirty = 1
+        mblnDirty = Modified.Yes
     End Sub
 #End Region
 
@@ -127,7 +127,7 @@ Public Class M_RegionMainGroup
                         sFinCode = ""
                         DeleteDirty = 0
                         '   Set mblnDirty as 0 to indicate no action or change has taken place
-                        mblnDirty = 0
+                        mblnDirty = Modified.No
                         '   Application focus shift to summary tab
                         tabInfomation.SelectTab("tabpSummary")
                 End Select
@@ -147,7 +147,7 @@ Public Class M_RegionMainGroup
                     .gf_SaveRecord(dgvSelectRegion, sFinCode, txtRegionCode.Text, txtDescription.Text, rbtnCustLocation, rbtnCustAssets, Me.Name)
 
                     '   Set mblnDirty as 0 to indicate no action or change has taken place
-                    mblnDirty = 0
+                    mblnDirty = Modified.No
                     '   Close the form
                     Me.Close()
                 End If
@@ -177,7 +177,7 @@ Public Class M_RegionMainGroup
                     '   Application focus shift to first textbox
                     txtRegionCode.Focus()
                     '   Set mblnDirty as 0 to indicate no action or change has taken place
-                    mblnDirty = 0
+                    mblnDirty = Modified.No
                 End If
             End If
         End With
@@ -194,7 +194,7 @@ Public Class M_RegionMainGroup
                 tlbBsForm_ToolBarbtnSaveNClose_Click()
             Case DialogResult.No
                 '   Set mblnDirty as 0 to indicate the changes were discarded
-                mblnDirty = 0
+                mblnDirty = Modified.No
         End Select
         ClickTime = 0
     End Sub
@@ -267,7 +267,7 @@ Public Class M_RegionMainGroup
                 Call RetrieveFormData(sFinCode)
 
                 '   Set mblnDirty as 0 to indicate no action or change has taken place
-                mblnDirty = 0
+                mblnDirty = Modified.No
 
                 ' Moved only after the load succeeds. Any exception is swallowed and leaves the
                 ' position unchanged.
@@ -287,7 +287,7 @@ Public Class M_RegionMainGroup
                 Call RetrieveFormData(sFinCode)
 
                 '   Set mblnDirty as 0 to indicate no action or change has taken place
-                mblnDirty = 0
+                mblnDirty = Modified.No
 
                 iCurRow = iCurRow + 1
             End If
@@ -301,7 +301,7 @@ Public Class M_RegionMainGroup
     '   Setting mblnDirty to 1 if any data is entered
     Private Sub DataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtRegionCode.TextChanged, txtDescription.TextChanged
         '   Set mblnDirty as 1 to indicate data had been updated
-        mblnDirty = 1
+        mblnDirty = Modified.Yes
         '   Refresh error provider
         fMdiForm.ErrorProvider.Clear()
     End Sub
@@ -371,7 +371,7 @@ Public Class M_RegionMainGroup
             ' the summary for the copied filter.
             Call rbtnSAssLoc_Click(Nothing, Nothing)
             fMdiForm.ErrorProvider.Clear()
-            mblnDirty = 0
+            mblnDirty = Modified.No
             DeleteDirty = 0
 
         Else
@@ -383,7 +383,7 @@ Public Class M_RegionMainGroup
             End If
             Call rbtnCustAssets_Click(Nothing, Nothing)
             txtRegionCode.Focus()
-            mblnDirty = 0
+            mblnDirty = Modified.No
         End If
     End Sub
 
@@ -396,7 +396,7 @@ Public Class M_RegionMainGroup
             If gf_CloseForm(mblnDirty) = DialogResult.Yes Then
                 Call tlbBsForm_ToolBarbtnSaveNNew_Click()
             Else
-                mblnDirty = 0
+                mblnDirty = Modified.No
             End If
         End If
     End Sub

@@ -88,7 +88,7 @@ Public Class M_UserUtility
                 End If
             End If
 
-            mblnDirty = 0
+            mblnDirty = FMergeBusiness.clsData.Modified.No
 
         End If
     End Sub

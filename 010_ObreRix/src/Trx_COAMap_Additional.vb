@@ -44,7 +44,7 @@ Public Class Trx_COAMap_Additional
 
         ' Reset after setup, in case the lookups filled during setup fired the TextChanged
         ' handlers that set the flag.
-        mblnDirty = 0
+        mblnDirty = FMergeBusiness.clsData.Modified.No
 
         '//Show Login Form
         gclsMain.gf_Login(Me, "Trx_COAMap_Additional")
@@ -118,7 +118,7 @@ Public Class Trx_COAMap_Additional
     End Sub
 
     Private Sub cboLevel4AccountCode_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboLevel4AccountCode.TextChanged
-        mblnDirty = 1
+        mblnDirty = FMergeBusiness.clsData.Modified.Yes
         mdiMain.ErrorProvider.Clear()
 
         ' An empty account, as set by an entity change or a clear, loads no segmentation.
@@ -185,7 +185,7 @@ Public Class Trx_COAMap_Additional
         cboEntity.Focus()
         ' Reset after gf_ClearForm, because clearing the fields can fire the TextChanged handlers
         ' that set the flag.
-        mblnDirty = 0
+        mblnDirty = FMergeBusiness.clsData.Modified.No
     End Sub
 
 #End Region
@@ -204,7 +204,7 @@ Public Class Trx_COAMap_Additional
         If dlgResult = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         ElseIf dlgResult = Windows.Forms.DialogResult.No Then
-            mblnDirty = 0
+            mblnDirty = FMergeBusiness.clsData.Modified.No
         End If
         ClickTime = 0
     End Sub
@@ -225,7 +225,7 @@ Public Class Trx_COAMap_Additional
                                   dgvCountry, dgvCustomerLocation, dgvIndustry) = True Then
                     ' Cleared before Close, so only a successful save leaves the form marked
                     ' clean.
-                    mblnDirty = 0
+                    mblnDirty = FMergeBusiness.clsData.Modified.No
                     Me.Close()
 
 
@@ -262,7 +262,7 @@ Public Class Trx_COAMap_Additional
                 ' the new row is listed.
                 .gf_ClearForm(Me)
                 cboEntity.Focus()
-                mblnDirty = 0
+                mblnDirty = FMergeBusiness.clsData.Modified.No
                 End If
 
             End If
@@ -277,7 +277,7 @@ Public Class Trx_COAMap_Additional
 
     Private Sub txtAccountCode_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtAccountCode.TextChanged, txtDescription.TextChanged
         '//Dirty Bit
-        mblnDirty = 1
+        mblnDirty = FMergeBusiness.clsData.Modified.Yes
         mdiMain.ErrorProvider.Clear()
     End Sub
 
@@ -304,7 +304,7 @@ Public Class Trx_COAMap_Additional
             Else
                 '//Clear form
                 pclsTrx_COAMap_Additional.gf_ClearForm(Me)
-                mblnDirty = 0
+                mblnDirty = FMergeBusiness.clsData.Modified.No
 
             End If
 

@@ -118,7 +118,7 @@ Partial Public Class Trx_CashFlowStatement
             Me.dgvNonCashIncome.Enabled = True
             Me.dgvMIAcqDisp.Enabled = True
         End If
-        mblnDirty = 1
+        mblnDirty = FMergeBusiness.clsData.Modified.Yes
     End Sub
     Private Sub cboEntity_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboEntity.DataCompleteBinding
         With cboEntity.frmLookUpDGV.dgvLookUp
@@ -148,7 +148,7 @@ Partial Public Class Trx_CashFlowStatement
             Me.dgvNonCashIncome.Enabled = True
             Me.dgvMIAcqDisp.Enabled = True
         End If
-        mblnDirty = 1
+        mblnDirty = FMergeBusiness.clsData.Modified.Yes
     End Sub
     Private Sub cboMainCat_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboMainCat.DataCompleteBinding
         With cboMainCat.frmLookUpDGV.dgvLookUp
@@ -169,7 +169,7 @@ Partial Public Class Trx_CashFlowStatement
         Else
             Me.cboSubCat.Enabled = True
         End If
-        mblnDirty = 1
+        mblnDirty = FMergeBusiness.clsData.Modified.Yes
     End Sub
     Private Sub cboMainCat_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboMainCat.Validating
         mdiMain.ErrorProvider.Clear()
@@ -204,7 +204,7 @@ Partial Public Class Trx_CashFlowStatement
             pclsCashFlowStatement.gf_TransHeader(cboCashFlowHeader, cboTransactionDesc, cboSubCat)
         End If
 
-        mblnDirty = 1
+        mblnDirty = FMergeBusiness.clsData.Modified.Yes
     End Sub
     Private Sub cboSubCat_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboSubCat.Validating
         mdiMain.ErrorProvider.Clear()
@@ -246,7 +246,7 @@ Partial Public Class Trx_CashFlowStatement
         Else
             Me.cboTransactionDesc.Enabled = True
         End If
-        mblnDirty = 1
+        mblnDirty = FMergeBusiness.clsData.Modified.Yes
     End Sub
     Private Sub cboCashFlowHeader_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboCashFlowHeader.Validating
         mdiMain.ErrorProvider.Clear()

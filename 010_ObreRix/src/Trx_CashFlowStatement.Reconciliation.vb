@@ -90,7 +90,7 @@ Partial Public Class Trx_CashFlowStatement
     ''' validation errors.
     ''' </summary>
     Private Shadows Sub DataTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboTransactionDesc.TextChanged, cboPeriod.TextChanged, txtAmount.TextChanged
-        mblnDirty = 1
+        mblnDirty = FMergeBusiness.clsData.Modified.Yes
         fMdiForm.ErrorProvider.Clear()
 
     End Sub
@@ -169,7 +169,7 @@ Partial Public Class Trx_CashFlowStatement
 #Region " (Controls) txtCashFlowForex_TextChanged - Recompute the forex total "
     Private Sub txtCashFlowForex_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCashFlowForex.TextChanged
         If chkEditCFForexDifference.Checked = True Then
-            mblnDirty = 1
+            mblnDirty = FMergeBusiness.clsData.Modified.Yes
             fMdiForm.ErrorProvider.Clear()
             ' Runs only in manual mode. Forex total = TB forex + cash flow forex + subgroup forex.
             ' For example, 10 + (−4) + 2 = 8.

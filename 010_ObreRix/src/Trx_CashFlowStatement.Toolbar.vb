@@ -131,7 +131,7 @@ Partial Public Class Trx_CashFlowStatement
                     ' Both flags are cleared so the freshly emptied form does not count as
                     ' changed.
                     Me.DeleteDirty = 0
-                    Me.mblnDirty = 0
+                    Me.mblnDirty = FMergeBusiness.clsData.Modified.No
                 End If
 
             End With
@@ -158,7 +158,7 @@ Partial Public Class Trx_CashFlowStatement
                     If .gf_SaveRecord(Me.sFinCode, Me.cboGroup, Me.cboEntity, Me.cboPeriod, Me.cboSubCat, Me.dgvCashFlowMovement, Me.dgvTransferInOut, Me.dgvNonCashIncome, Me.cboTransactionDesc, Me.txtAmount, Me.dgvMIAcqDisp, Me.chkEditCFForexDifference, Me.txtCashFlowForex, Me.Name) Then
                         ' Cleared before Close so the closing form is no longer treated as
                         ' modified.
-                        Me.mblnDirty = 0
+                        Me.mblnDirty = FMergeBusiness.clsData.Modified.No
                         Me.Close()
                     End If
                     ' Runs whether or not the save succeeded, so the wait cursor and loading
@@ -197,7 +197,7 @@ Partial Public Class Trx_CashFlowStatement
                         Me.ClearForm()
                         Me.bIsLoadForm = False
                         Me.cboPeriod.Focus()
-                        Me.mblnDirty = 0
+                        Me.mblnDirty = FMergeBusiness.clsData.Modified.No
                     End If
                     My.Forms.mdiMain.Cursor = Cursors.Default
                     System.Windows.Forms.Application.DoEvents()
@@ -219,7 +219,7 @@ Partial Public Class Trx_CashFlowStatement
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         ElseIf dlgResult = Windows.Forms.DialogResult.No Then
             ' The flag is cleared when the changes are discarded, so a later close check sees no changes.
-            Me.mblnDirty = 0
+            Me.mblnDirty = FMergeBusiness.clsData.Modified.No
         End If
         Me.ClickTime = 0
     End Sub

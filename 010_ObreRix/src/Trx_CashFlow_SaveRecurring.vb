@@ -46,7 +46,7 @@ Public Class Trx_CashFlow_SaveRecurring
         ' ClearForm assigns the text boxes, which can raise TextChanged and mark the form dirty,
         ' so the flag is reset afterwards and a freshly opened dialog is not reported as having
         ' unsaved changes.
-        mblnDirty = 0
+        mblnDirty = FMergeBusiness.clsData.Modified.No
         txtCode.Focus()
     End Sub
 

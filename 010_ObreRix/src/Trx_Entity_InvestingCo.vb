@@ -160,7 +160,7 @@ Public Class Trx_Entity_InvestingCo
                                 sFinEntityMainCode = ""
                                 Me.mblnDirty = "0"
                                 tabInfomation.SelectTab("tabpSummary")
-                                Me.mblnDirty = 0
+                                Me.mblnDirty = clsData.Modified.No
                             End If
                         End If
                     End If

@@ -134,7 +134,7 @@ Public Class Trx_JournalEntry_SaveRecurring
                 tlbBsForm_ToolBarbtnSaveNClose_Click()
             Case DialogResult.No
                 ' Cleared when the changes are discarded, so a later close does not prompt again.
-                mblnDirty = 0
+                mblnDirty = FMergeBusiness.clsData.Modified.No
         End Select
     End Sub
 
@@ -154,7 +154,7 @@ Public Class Trx_JournalEntry_SaveRecurring
                                         txtAggregate, dgDetailEntry, cboAggregate, chkIsGroup, txtRemarks, "Trx_JournalEntry_Template", chkSegment, _
                                         chkReminder, chkAutoReversal1, chkAutoReversal2) = True Then
                             ' Cleared before Close so the closing form reports no unsaved changes.
-                            mblnDirty = 0
+                            mblnDirty = FMergeBusiness.clsData.Modified.No
                             Me.Close()
                         End If
                     End If
@@ -170,7 +170,7 @@ Public Class Trx_JournalEntry_SaveRecurring
                         If .gf_SaveRecord("", cboInvestingCo, cboEntity, txtCode, txtDescription, chkIncludeSegment, _
                                         txtAggregate, dgDetailEntry, cboAggregate, chkIsGroup, cboSegmentType, txtRemarks, "Trx_JournalEntry_AddSgmt_Template", chkSegment, _
                                         chkReminder, chkAutoReversal1, chkAutoReversal2) = True Then
-                            mblnDirty = 0
+                            mblnDirty = FMergeBusiness.clsData.Modified.No
                             Me.Close()
                         End If
                     End If
@@ -184,7 +184,7 @@ Public Class Trx_JournalEntry_SaveRecurring
 
     Private Sub DataTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtDescription.TextChanged, _
     txtCode.TextChanged
-        mblnDirty = 1
+        mblnDirty = FMergeBusiness.clsData.Modified.Yes
         ' Any edit clears the error markers left by a failed validation.
         fMdiForm.ErrorProvider.Clear()
     End Sub
