@@ -106,7 +106,7 @@ Public Class M_COAFormula
         pclsCOAFormula.gf_ClearForm(Me)
         tabInfomation.SelectTab("tabpDetails")
         cboEntity.Focus()
-        mblnDirty = CType(0, clsData.Modified)
+        mblnDirty = clsData.Modified.No
 
     End Sub
 
@@ -120,7 +120,7 @@ Public Class M_COAFormula
             pclsCOAFormula.gf_ClearForm(Me)
             sFinCode = ""
             DeleteDirty = 0
-            mblnDirty = CType(0, clsData.Modified)
+            mblnDirty = clsData.Modified.No
             tabInfomation.SelectTab("tabpSummary")
 
         End If
@@ -133,7 +133,7 @@ Public Class M_COAFormula
             ' sFinCode is empty after Add or a clear, and holds the grid row's code after a
             ' double-click or navigation.
             pclsCOAFormula.gf_SaveRecord(sFinCode, cboGroup.Text("Fin_Entity_Main_Code"), cboEntity.Text("Fin_Entity_Main_Code"), cboFromAccCode.Text("AccSource"), cboToAccCode.Text("AccSource"), "", cboCOALevelOne.Text("Fin_COA_LevelOne_Code"))
-            mblnDirty = CType(0, clsData.Modified)
+            mblnDirty = clsData.Modified.No
             Me.Close()
         End If
 
@@ -147,7 +147,7 @@ Public Class M_COAFormula
             pclsCOAFormula.gf_ClearForm(Me)
             sFinCode = ""
             cboEntity.Focus()
-            mblnDirty = CType(0, clsData.Modified)
+            mblnDirty = clsData.Modified.No
         End If
 
     End Sub
@@ -163,7 +163,7 @@ Public Class M_COAFormula
             ' form.
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         ElseIf dlgClose = Windows.Forms.DialogResult.No Then
-            mblnDirty = CType(0, clsData.Modified)
+            mblnDirty = clsData.Modified.No
         End If
         ClickTime = 0
 
@@ -215,7 +215,7 @@ Public Class M_COAFormula
                 RetrieveFormData(sFinCode)
                 ' Reset after loading, because filling the lookups fires DataTextChanged and sets
                 ' the flag.
-                mblnDirty = CType(0, clsData.Modified)
+                mblnDirty = clsData.Modified.No
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
@@ -230,7 +230,7 @@ Public Class M_COAFormula
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value
                 RetrieveFormData(sFinCode)
-                mblnDirty = CType(0, clsData.Modified)
+                mblnDirty = clsData.Modified.No
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
@@ -246,7 +246,7 @@ Public Class M_COAFormula
         pclsCOAFormula.gf_ClearForm(Me)
         sFinCode = ""
         DeleteDirty = 0
-        mblnDirty = CType(0, clsData.Modified)
+        mblnDirty = clsData.Modified.No
         gclsError.gf_ErrorHandler(ex)
     End Sub
 #End Region
@@ -257,7 +257,7 @@ Public Class M_COAFormula
     ''' modified, so callers reset mblnDirty after loading.
     ''' </summary>
     Private Sub DataTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboCOALevelOne.TextChanged, cboFromAccCode.TextChanged, cboToAccCode.TextChanged, cboEntity.TextChanged, cboGroup.TextChanged
-        mblnDirty = CType(1, clsData.Modified)
+        mblnDirty = clsData.Modified.Yes
     End Sub
 
     Private Sub dgvSummary_DoubleClick() Handles dgvSummary.DGV_Ext_CellDoubleClick
@@ -273,7 +273,7 @@ Public Class M_COAFormula
         ' Marks that a stored record is loaded; gf_DeleteInfo receives this flag, and the summary
         ' tab resets it to 0.
         DeleteDirty = 1
-        mblnDirty = CType(0, clsData.Modified)
+        mblnDirty = clsData.Modified.No
     End Sub
 
     Private Sub cboGroup_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cboGroup.Validating, cboEntity.Validating
@@ -334,11 +334,11 @@ Public Class M_COAFormula
         If tabInfomation.SelectedIndex = 0 Then
             pclsCOAFormula.gf_ClearForm(Me)
             fMdiForm.ErrorProvider.Clear()
-            mblnDirty = CType(0, clsData.Modified)
+            mblnDirty = clsData.Modified.No
             DeleteDirty = 0
         Else
             cboEntity.Focus()
-            mblnDirty = CType(0, clsData.Modified)
+            mblnDirty = clsData.Modified.No
         End If
     End Sub
 
@@ -351,7 +351,7 @@ Public Class M_COAFormula
             If clsData.gf_CloseForm(mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 tlbBsForm_ToolBarbtnSaveNNew_Click()
             End If
-            mblnDirty = CType(1, clsData.Modified)
+            mblnDirty = clsData.Modified.Yes
         End If
 
     End Sub

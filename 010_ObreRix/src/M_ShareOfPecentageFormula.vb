@@ -85,7 +85,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
     Private Sub pf_cboEntityLookUpTextChanged()
         Try
             fMdiForm.ErrorProvider.Clear()
-            mblnDirty = CType(1, FMergeBusiness.clsData.Modified)
+            mblnDirty = FMergeBusiness.clsData.Modified.Yes
             cboRelationship.Text = gc_strEmptyString
             If cboEntity.Text.Trim <> gc_strEmptyString And cboInvCo.Text.Trim <> gc_strEmptyString Then
                 cboRelationship.Enabled = True
@@ -129,7 +129,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
         tabInfomation.SelectTab("tabpDetails")
         txtDescription.Focus()
         ClearForm()
-        mblnDirty = CType(0, clsData.Modified)
+        mblnDirty = clsData.Modified.No
 
     End Sub
 
@@ -154,7 +154,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
         DeleteDirty = 1
         ' The fields filled during the load fire the change handlers that mark the form dirty, so
         ' the flag is reset afterwards.
-        mblnDirty = CType(0, clsData.Modified)
+        mblnDirty = clsData.Modified.No
     End Sub
 #End Region
 
@@ -169,7 +169,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
                         .gf_ClearForm(Me)
                         txtDescription.Focus()
                         sFinFormulaCode = gc_strEmptyString
-                        mblnDirty = CType(0, clsData.Modified)
+                        mblnDirty = clsData.Modified.No
                         tabInfomation.SelectTab("tabpSummary")
                     Else
                         gclsError.gf_ErrorHandler(ErrorMsg, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
@@ -195,7 +195,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
 
                             .gf_SaveRecord(sFinFormulaCode, txtDescription, cboEntity, cboInvCo, RtxtFormula, chkDirectDisplay, chkDirectDisplayGroup, chkDirectDisplayPercentage, rbtnIndirect, rbtnEffective, numP1, cboRelationship, chkNotApplication, Me.Name)
                             ' The form is marked unmodified before closing.
-                            mblnDirty = CType(0, clsData.Modified)
+                            mblnDirty = clsData.Modified.No
                             Me.Close()
                         Else
                             RtxtResult.Text = gc_strEmptyString : numP2.Text = "0" : numP3.Text = "0"
@@ -220,7 +220,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
                             ClearForm()
                             txtDescription.Focus()
                             sFinFormulaCode = gc_strEmptyString
-                            mblnDirty = CType(0, clsData.Modified)
+                            mblnDirty = clsData.Modified.No
                         Else
                             RtxtResult.Text = gc_strEmptyString : numP2.Text = "0" : numP3.Text = "0"
                         End If
@@ -240,7 +240,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
         If dlgClose = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         ElseIf dlgClose = Windows.Forms.DialogResult.No Then
-            mblnDirty = CType(0, FMergeBusiness.clsData.Modified)
+            mblnDirty = FMergeBusiness.clsData.Modified.No
         End If
         ClickTime = 0
     End Sub
@@ -271,14 +271,14 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
             With pclsMShareOfPercentageFormula
                 .gf_IntializeForm(dgvSummary, cboEntity, cboInvCo, cboEntityBetween)
                 fMdiForm.ErrorProvider.Clear()
-                mblnDirty = CType(0, clsData.Modified)
+                mblnDirty = clsData.Modified.No
                 DeleteDirty = 0
                 .gf_ClearForm(Me)
                 ClearForm()
             End With
         Else
             txtDescription.Focus()
-            mblnDirty = CType(0, clsData.Modified)
+            mblnDirty = clsData.Modified.No
         End If
 
 
@@ -300,7 +300,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
                     .gf_ClearForm(Me)
                     .gf_IntializeForm(dgvSummary, cboEntity, cboInvCo, cboEntityBetween)
                     ClearForm()
-                    mblnDirty = CType(0, clsData.Modified)
+                    mblnDirty = clsData.Modified.No
                     DeleteDirty = 0
                 End If
             End With
@@ -507,7 +507,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
     End Sub
 
     Private Sub DataTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtDescription.TextChanged, chkDirectDisplay.CheckedChanged, chkDirectDisplayGroup.CheckedChanged, chkDirectDisplayPercentage.CheckedChanged
-        mblnDirty = CType(1, clsData.Modified)
+        mblnDirty = clsData.Modified.Yes
         fMdiForm.ErrorProvider.Clear()
     End Sub
     ''' <summary>
@@ -515,7 +515,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
     ''' shown while the formula is being edited.
     ''' </summary>
     Private Sub DataTextChanged2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RtxtFormula.TextChanged
-        mblnDirty = CType(1, clsData.Modified)
+        mblnDirty = clsData.Modified.Yes
     End Sub
 
     ''' <summary>
@@ -523,7 +523,7 @@ Public Class M_ShareOfPecentageFormula : Inherits bsForm
     ''' relationship, left blank.
     ''' </summary>
     Private Sub chkNotApplication_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkNotApplication.CheckedChanged
-        mblnDirty = CType(1, FMergeBusiness.clsData.Modified)
+        mblnDirty = FMergeBusiness.clsData.Modified.Yes
         fMdiForm.ErrorProvider.Clear()
         cboRelationship.Enabled = True
         cboRelationship.Text = gc_strEmptyString
