@@ -174,7 +174,7 @@ Public Class clsRpt_NotesReportV2
             ' The first note is ticked by default so the form passes validation without user
             ' action.
             If dgObject.RowCount > 0 Then
-                dgObject.Rows(0).Cells("Select").Value = CBool(True)
+                dgObject.Rows(0).Cells("Select").Value = True
             End If
 
         Catch ex As Exception

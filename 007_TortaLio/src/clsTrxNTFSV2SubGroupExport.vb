@@ -574,16 +574,16 @@ Public Class clsTrxNTFSV2SubGroupExport
             ParamFinPeriodCode.Value = cboPeriod.Text("Fin_Period_Code")
 
             If chkAllTemplate.Checked = True Then
-                ParamAllTemplate.Value = CInt(1)
-                ParamTemplatePlan.Value = CInt(0)
-                ParamNotesMainCode.Value = CInt(0)
+                ParamAllTemplate.Value = 1
+                ParamTemplatePlan.Value = 0
+                ParamNotesMainCode.Value = 0
             Else
-                ParamAllTemplate.Value = CInt(0)
+                ParamAllTemplate.Value = 0
                 If chkTemplatePlan.Checked = True Then
-                    ParamTemplatePlan.Value = CInt(1)
+                    ParamTemplatePlan.Value = 1
                     ParamNotesMainCode.Value = cboTemplate.Text("Fin_Notes_TemplatePlan_Code")
                 Else
-                    ParamTemplatePlan.Value = CInt(0)
+                    ParamTemplatePlan.Value = 0
                     ParamNotesMainCode.Value = cboTemplate.Text("Fin_Notes_Code")
                 End If
             End If
