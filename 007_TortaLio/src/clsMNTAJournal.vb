@@ -715,7 +715,7 @@ Public Class clsMNTAJournal
                                 ByRef iType As Integer) As Boolean
         Dim dtstDetail As DataSet
         Dim sSQLQuerry As String
-        Dim str As String
+        Dim sCodeOrDescription As String
 
         Try
             gf_Validate = True
@@ -725,18 +725,18 @@ Public Class clsMNTAJournal
             'Validation for   Multiple Entry
             '----------------------------------------------------------------------------------
 
-            str = txtObjext.Text
+            sCodeOrDescription = txtObjext.Text
 
             ' Quotes are doubled here directly instead of through SqlLiteral; the effect is the
             ' same.
-            str = str.Replace("'", "''")
+            sCodeOrDescription = sCodeOrDescription.Replace("'", "''")
 
             If iType = 0 Then
                 sSQLQuerry = "SELECT * FROM M_Notes_Journal_Setup_Main WITH (NOLOCK) WHERE GroupCode = '" & intGroupId & "' AND " & _
-                             "NTFS_M_JournalCode = '" & str & "'"
+                             "NTFS_M_JournalCode = '" & sCodeOrDescription & "'"
             Else
                 sSQLQuerry = "SELECT * FROM M_Notes_Journal_Setup_Main WITH (NOLOCK) WHERE GroupCode = '" & intGroupId & "' AND " & _
-                            "NTFS_M_JournalDescription = '" & str & "'"
+                            "NTFS_M_JournalDescription = '" & sCodeOrDescription & "'"
             End If
 
             ' When editing, the rule itself is excluded so an unchanged code or description is not

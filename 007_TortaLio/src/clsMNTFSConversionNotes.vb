@@ -172,11 +172,11 @@ Public Class clsMNTFSConversionNotes : Inherits clsData
             End If
 
 
-            Dim str As String = txtSubCategoryCode.Text
+            Dim sSubCategoryCode As String = txtSubCategoryCode.Text
 
             ' The blank check above only rejects an all-space code. Here, any space anywhere is
             ' rejected.
-            If str.Contains(" ") = True Then
+            If sSubCategoryCode.Contains(" ") = True Then
                 ErrorProvider.SetError(txtSubCategoryCode, clsError.resourcesError.GetString("CodeWithSpace"))
                 Return False
             End If
