@@ -710,7 +710,7 @@ Public Class clsMNTAJournal
     ''' in the group.
     ''' </summary>
     Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
-                                ByRef txtObjext As FMerge_TextBox, _
+                                ByRef txtCodeOrDescription As FMerge_TextBox, _
                                 ByRef sFinCode As String, _
                                 ByRef iType As Integer) As Boolean
         Dim dtstDetail As DataSet
@@ -725,7 +725,7 @@ Public Class clsMNTAJournal
             'Validation for   Multiple Entry
             '----------------------------------------------------------------------------------
 
-            sCodeOrDescription = txtObjext.Text
+            sCodeOrDescription = txtCodeOrDescription.Text
 
             ' Quotes are doubled here directly instead of through SqlLiteral; the effect is the
             ' same.
@@ -752,9 +752,9 @@ Public Class clsMNTAJournal
                     With .Tables(0)
                         If .Rows.Count > 0 Then
                             If iType = 0 Then
-                                ErrorProvider.SetError(txtObjext, clsError.resourcesError.GetString("InvalidCodeUsed"))
+                                ErrorProvider.SetError(txtCodeOrDescription, clsError.resourcesError.GetString("InvalidCodeUsed"))
                             Else
-                                ErrorProvider.SetError(txtObjext, clsError.resourcesError.GetString("InvalidDescriptionUsed"))
+                                ErrorProvider.SetError(txtCodeOrDescription, clsError.resourcesError.GetString("InvalidDescriptionUsed"))
                             End If
 
                             Return False

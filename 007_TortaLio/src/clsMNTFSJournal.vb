@@ -619,7 +619,7 @@ Public Class clsMNTFSJournal
     ''' Checks that the code or description is not already used in the group. sFinCode excludes the
     ''' rule being edited; when it is empty the rule is new and every existing row counts.
     ''' </summary>
-    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtObjext As FMerge_TextBox, ByRef sFinCode As String, ByRef iType As Integer) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As ErrorProvider, ByRef txtCodeOrDescription As FMerge_TextBox, ByRef sFinCode As String, ByRef iType As Integer) As Boolean
         Dim dsData As DataSet
         Dim strSQLQuerry As String
         Dim strValidate As String
@@ -628,7 +628,7 @@ Public Class clsMNTFSJournal
 
             ErrorProvider.Clear()
 
-            strValidate = txtObjext.Text
+            strValidate = txtCodeOrDescription.Text
             ' Quotes are doubled so the typed text stays inside the SQL string literal.
             strValidate = strValidate.Replace("'", "''")
 
@@ -652,9 +652,9 @@ Public Class clsMNTFSJournal
                     With .Tables(0)
                         If .Rows.Count > 0 Then
                             If iType = 0 Then
-                                ErrorProvider.SetError(txtObjext, clsError.resourcesError.GetString("InvalidCodeUsed"))
+                                ErrorProvider.SetError(txtCodeOrDescription, clsError.resourcesError.GetString("InvalidCodeUsed"))
                             Else
-                                ErrorProvider.SetError(txtObjext, clsError.resourcesError.GetString("InvalidDescriptionUsed"))
+                                ErrorProvider.SetError(txtCodeOrDescription, clsError.resourcesError.GetString("InvalidDescriptionUsed"))
                             End If
                             gf_Validate = False
                             Exit Function

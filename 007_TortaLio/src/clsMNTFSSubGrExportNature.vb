@@ -340,7 +340,7 @@ Public Class clsMNTFSSubGrExportNature
     ''' Description. Matching is exact after quotes are doubled. An exception counts as a failed
     ''' check.
     ''' </summary>
-    Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtObjext As DrateTix.FMerge_TextBox, ByRef sFinCode As String, ByRef iType As Integer) As Boolean
+    Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, ByRef txtCodeOrDescription As DrateTix.FMerge_TextBox, ByRef sFinCode As String, ByRef iType As Integer) As Boolean
         Dim sSQL As String
         Dim dsData As DataSet
         Dim sText As String
@@ -349,7 +349,7 @@ Public Class clsMNTFSSubGrExportNature
             gf_Validate = True
             ErrorProvider.Clear()
 
-            sText = txtObjext.Text
+            sText = txtCodeOrDescription.Text
             sText = sText.Replace("'", "''")
 
             sSQL = "SELECT * FROM M_NotesV2_SubGroupExport_Nature_Main WITH (NOLOCK) WHERE GroupCode = '" & clsData.intGroupId & "' AND "
@@ -372,9 +372,9 @@ Public Class clsMNTFSSubGrExportNature
                     With .Tables(0)
                         If .Rows.Count > 0 Then
                             If iType = 0 Then
-                                ErrorProvider.SetError(txtObjext, clsError.resourcesError.GetString("InvalidCodeUsed"))
+                                ErrorProvider.SetError(txtCodeOrDescription, clsError.resourcesError.GetString("InvalidCodeUsed"))
                             Else
-                                ErrorProvider.SetError(txtObjext, clsError.resourcesError.GetString("InvalidDescriptionUsed"))
+                                ErrorProvider.SetError(txtCodeOrDescription, clsError.resourcesError.GetString("InvalidDescriptionUsed"))
                             End If
                             Return False
                         End If
