@@ -28,11 +28,11 @@ Partial Public Class M_GroupAccess
     End Sub
 
     Private Sub M_GroupAccess_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        Dim iAllowView As Boolean = gf_ValidateAllowViewForm("GrpAccess", UserGroupId, False)
+        Dim blnAllowView As Boolean = gf_ValidateAllowViewForm("GrpAccess", UserGroupId, False)
 
         ' This runs after Load, so the data is already loaded when a user without view rights sees
         ' the form close.
-        If iAllowView = False Then
+        If blnAllowView = False Then
             Me.Close()
             Exit Sub
         End If

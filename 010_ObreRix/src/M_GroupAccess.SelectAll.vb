@@ -59,13 +59,13 @@ Partial Public Class M_GroupAccess
             If .Columns.Count > 0 Then
                 If .Rows.Count > 0 Then
                     ' This holds the name of the column that carries each row's privilege code.
-                    Const intCol_SubMenuDetailCode As String = "UserPrivilege_DetailCode"
+                    Const strCol_SubMenuDetailCode As String = "UserPrivilege_DetailCode"
 
                     Dim strSubMenuDetailCode As String = ""
                     For i As Integer = 0 To .Rows.Count - 1
                         ' The privilege code picks both the table row and the case below. Each row
                         ' is checked against the table on its own, one row at a time.
-                        strSubMenuDetailCode = .Rows(i).Cells(intCol_SubMenuDetailCode).Value
+                        strSubMenuDetailCode = .Rows(i).Cells(strCol_SubMenuDetailCode).Value
                         ' Cells marked ReadOnly keep their current value. The grant loops further
                         ' down write grid cells directly and do not check ReadOnly.
                         If Not .Rows(i).Cells("GA_Save").ReadOnly = True Then
@@ -189,7 +189,7 @@ Partial Public Class M_GroupAccess
                                     ' position is not known. Every row with that code is ticked,
                                     ' read-only or not.
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "COAMapping" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "COAMapping" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -208,7 +208,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "COAMapping" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "COAMapping" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -225,7 +225,7 @@ Partial Public Class M_GroupAccess
                                     ' Unlike the Save-keyed case above, this grant also ticks the
                                     ' JournalMaster grid cell, not just its table row.
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "JournalMaster" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "JournalMaster" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                         End If
                                     Next
@@ -245,11 +245,11 @@ Partial Public Class M_GroupAccess
                                     ' JournalMaster only Save, the same as in the table grant
                                     ' above.
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "JournalMaster" _
-                                        Or Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "JournalEntry" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "JournalMaster" _
+                                        Or Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "JournalEntry" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                         End If
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "JournalEntry" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "JournalEntry" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
                                     Next
@@ -267,10 +267,10 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "Currency" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "Currency" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                         End If
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "Currency" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "Currency" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
                                     Next
@@ -289,7 +289,7 @@ Partial Public Class M_GroupAccess
                                     ' Only PreTBAdjJr is ticked in the grid here. JournalMaster's
                                     ' grid Save comes from the second pass.
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "PreTBAdjJr" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "PreTBAdjJr" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -309,7 +309,7 @@ Partial Public Class M_GroupAccess
                                     ' Only NTFSTrans is ticked in the grid here. JournalMaster's
                                     ' grid Save comes from the second pass.
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "NTFSTrans" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "NTFSTrans" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -327,7 +327,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "AdvInterCoTrans" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "AdvInterCoTrans" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -343,7 +343,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "AdvInterCoSetup" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "AdvInterCoSetup" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -359,7 +359,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "SOPLInvAdjSetup" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "SOPLInvAdjSetup" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -375,7 +375,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "SOPLInvAdjTrans" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "SOPLInvAdjTrans" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -391,7 +391,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "CompareModuleSetup" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "CompareModuleSetup" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -410,7 +410,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "InterCoTrans" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "InterCoTrans" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -428,7 +428,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "OCITrans" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "OCITrans" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -444,7 +444,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "OCISetup" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "OCISetup" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -460,7 +460,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "CashFlowSetup" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "CashFlowSetup" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -476,7 +476,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "CashFlowTrans" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "CashFlowTrans" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -495,8 +495,8 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "CashFlowTrans" _
-                                        Or Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "InterCoDiv" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "CashFlowTrans" _
+                                        Or Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "InterCoDiv" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -512,7 +512,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "SOCIESetup" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "SOCIESetup" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -528,7 +528,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "DataExtractExpSetup" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "DataExtractExpSetup" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -544,7 +544,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "XBRLSetup" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "XBRLSetup" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -560,7 +560,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "NTFSSetup" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "NTFSSetup" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -576,7 +576,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "SOCIETrans" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "SOCIETrans" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -594,7 +594,7 @@ Partial Public Class M_GroupAccess
                                         Next
                                     End If
                                     For k As Integer = 0 To Me.dgSubMenu.Rows.Count - 1
-                                        If Me.dgSubMenu.Rows(k).Cells(intCol_SubMenuDetailCode).Value = "BudgetTrans" Then
+                                        If Me.dgSubMenu.Rows(k).Cells(strCol_SubMenuDetailCode).Value = "BudgetTrans" Then
                                             Me.dgSubMenu.Rows(k).Cells("GA_Save").Value = True
                                             Me.dgSubMenu.Rows(k).Cells("GA_Delete").Value = True
                                         End If
@@ -615,14 +615,14 @@ Partial Public Class M_GroupAccess
             ' JournalEntry grid cells.
             If .Columns.Count > 0 Then
                 If .Rows.Count > 0 Then
-                    Const intCol_SubMenuDetailCode As String = "UserPrivilege_DetailCode"
+                    Const strCol_SubMenuDetailCode As String = "UserPrivilege_DetailCode"
 
                     Dim strSubMenuDetailCode As String = ""
                     ' This pass reads dtblGroupAccess but writes only grid cells, and it only ever
                     ' turns cells on. When the switch is cleared, a row whose read-only Process
                     ' cell is still True keeps its dependents' Save and Delete cells ticked here.
                     For i As Integer = 0 To .Rows.Count - 1
-                        strSubMenuDetailCode = .Rows(i).Cells(intCol_SubMenuDetailCode).Value
+                        strSubMenuDetailCode = .Rows(i).Cells(strCol_SubMenuDetailCode).Value
                         Select Case strSubMenuDetailCode
                             Case "JournalEntry"
                                 If .Rows(i).Cells("GA_Save").Value = False Then

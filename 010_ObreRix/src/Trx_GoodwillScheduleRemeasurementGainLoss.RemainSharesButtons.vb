@@ -6,13 +6,13 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
     ''' fails, the amount box keeps its previous value.
     ''' </summary>
     Private Sub btnRemainPostAcqReserveCurYr_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRemainPostAcqReserveCurYr.Click
-        Dim bItem As Double
+        Dim dblAmount As Double
         Try
             If pclsTrxGoodwillScheduleMain.gf_ValidateBatchProcessUserSecurities = True Then
                 If pclsTrxGoodwillScheduleMain.gf_Validate(fMdiForm.ErrorProvider, cboInvestmentAssociates, TabDetails, "TabAccountCode") = True Then
-                    bItem = pclsReMeasurementGainLossPreSubsi.gf_RetrievePostAcqReserveAmt(True, gf_Period(dtpDate.Value), cboEntity, cboInvestmentAssociates.Text("Fin_COA_Code"))
+                    dblAmount = pclsReMeasurementGainLossPreSubsi.gf_RetrievePostAcqReserveAmt(True, gf_Period(dtpDate.Value), cboEntity, cboInvestmentAssociates.Text("Fin_COA_Code"))
                     ' False converts to 0 decimal places, so 1234.56 displays as 1,235.
-                    numRemainPostAcqReserveCurYr.Text = FormatNumber(IsDBNumberNull(bItem), False)
+                    numRemainPostAcqReserveCurYr.Text = FormatNumber(IsDBNumberNull(dblAmount), False)
                 End If
             End If
         Catch ex As Exception
@@ -21,7 +21,7 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
         End Try
     End Sub
     Private Sub btnRemainImpairmentGoodwill_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemainImpairmentGoodwill.Click
-        Dim bItem As Double
+        Dim dblAmount As Double
         Try
             Dim cls As clsTrxGoodwillScheduleMain = pclsTrxGoodwillScheduleMain
             If cls.gf_ValidateBatchProcessUserSecurities = True Then
@@ -29,9 +29,9 @@ Partial Public Class Trx_GoodwillScheduleRemeasurementGainLoss
                 ' is then passed on.
                 If cls.gf_ValidateInvComp(fMdiForm.ErrorProvider, cboInvComp) = True Then
                     If cls.gf_Validate(fMdiForm.ErrorProvider, cboAccImpairment, TabDetails, "TabAccountCode") = True Then
-                        bItem = 0
-                        bItem = pclsReMeasurementGainLossPreSubsi.gf_retrieveAccumulatedImpairmentAmt(gf_Period(dtpDate.Value), cboEntity, cboInvComp.Text("Fin_Entity_Main_Code"), cboAccImpairment.Text("Fin_COA_Code"), txtAggregateCode2.Text)
-                        numRemainImpairmentGoodwill.Text = FormatNumber(IsDBNumberNull(bItem), False)
+                        dblAmount = 0
+                        dblAmount = pclsReMeasurementGainLossPreSubsi.gf_retrieveAccumulatedImpairmentAmt(gf_Period(dtpDate.Value), cboEntity, cboInvComp.Text("Fin_Entity_Main_Code"), cboAccImpairment.Text("Fin_COA_Code"), txtAggregateCode2.Text)
+                        numRemainImpairmentGoodwill.Text = FormatNumber(IsDBNumberNull(dblAmount), False)
                     End If
                 End If
             End If
