@@ -542,7 +542,7 @@ Public Class clsMNTFSTemplatePlan
 
     Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, _
                                     ByRef bAll As Boolean, _
-                                    ByRef sFinNote As Integer, _
+                                    ByRef iFinNote As Integer, _
                                     ByRef sFormName As String) As Boolean
         Try
             If sFinCode = "" Then
@@ -570,8 +570,8 @@ Public Class clsMNTFSTemplatePlan
 
             objCommGroup.Value = clsData.GroupId
             objCommFinCode.Value = sFinCode
-            If sFinNote <> 0 Then
-                objCommFinNote.Value = sFinNote
+            If iFinNote <> 0 Then
+                objCommFinNote.Value = iFinNote
             Else
                 objCommFinNote.Value = 0
             End If

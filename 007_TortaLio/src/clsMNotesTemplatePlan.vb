@@ -638,7 +638,7 @@ ExitFunction:
     ''' bDelete True runs the delete in its own transaction. False expects the caller to have opened
     ''' one and to commit or roll it back. An empty key returns False without calling the procedure.
     ''' </summary>
-    Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, ByVal bAll As Boolean, ByVal bDelete As Boolean, ByRef sFinNote As Integer) As Boolean
+    Public Overloads Function gf_DeleteRecord(ByRef sFinCode As String, ByVal bAll As Boolean, ByVal bDelete As Boolean, ByRef iFinNote As Integer) As Boolean
 
         Dim sSQL As String
         Dim ParamSubGroupCode, ParamFinCode, ParamAll, ParamFinNote As SqlClient.SqlParameter
@@ -661,9 +661,9 @@ ExitFunction:
             ParamSubGroupCode.Value = FMergeBusiness.clsData.GroupId
             ParamFinCode.Value = sFinCode
 
-            ' A zero sFinNote is sent as 0 rather than left unset.
-            If sFinNote <> 0 Then
-                ParamFinNote.Value = sFinNote
+            ' A zero iFinNote is sent as 0 rather than left unset.
+            If iFinNote <> 0 Then
+                ParamFinNote.Value = iFinNote
             Else
                 ParamFinNote.Value = 0
             End If

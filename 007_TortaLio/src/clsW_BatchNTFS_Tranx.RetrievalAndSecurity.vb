@@ -97,7 +97,7 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
     ''' including the previous period, limited to the financial year of the selected period. Returns
     ''' 0 when nothing matches or on error.
     ''' </summary>
-    Public Function gf_RetrievePreviousYTD(ByRef sEntity As String, ByRef iFinNote As String, ByRef sValuesType As String, ByRef sFin_Notes_SubTranx_Code As String, ByRef sFin_Notes_SubCategory_Code As String, ByRef cboPeriod As FMerge_LookUp) As Decimal
+    Public Function gf_RetrievePreviousYTD(ByRef sEntity As String, ByRef sFinNote As String, ByRef sValuesType As String, ByRef sFin_Notes_SubTranx_Code As String, ByRef sFin_Notes_SubCategory_Code As String, ByRef cboPeriod As FMerge_LookUp) As Decimal
 
         Try
             Dim dsList As DataSet
@@ -125,7 +125,7 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
             paramGroupCode.Value = CStr(GroupId)
             ' Appending "" turns Nothing into an empty string, so no parameter is sent as null.
             paramEntity.Value = sEntity & ""
-            paramFinNote.Value = iFinNote & ""
+            paramFinNote.Value = sFinNote & ""
             paramSubTranx.Value = sFin_Notes_SubTranx_Code & ""
             paramSubCategory.Value = sFin_Notes_SubCategory_Code & ""
             paramPrevPeriod.Value = sPrevPeriod & ""
@@ -169,7 +169,7 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
         Dim xlWorkBook As Excel.Workbook = Nothing
         Try
             Dim nCol As Integer
-            Dim strCellColumn As Integer
+            Dim iColumnWidth As Integer
             Dim xlWorkSheet As Excel.Worksheet  'add new worksheet name
             xlApp = New Excel.Application
             xlApp.IgnoreRemoteRequests = True
@@ -234,14 +234,14 @@ Partial Public Class clsW_BatchNTFS_Tranx : Inherits clsData
                 For nCol = 0 To 2
                     Select Case nCol
                         Case 0
-                            strCellColumn = 20
+                            iColumnWidth = 20
                         Case 1
-                            strCellColumn = 40
+                            iColumnWidth = 40
                         Case Else
-                            strCellColumn = 150
+                            iColumnWidth = 150
                     End Select
 
-                    .Columns(nCol + 1).ColumnWidth = strCellColumn
+                    .Columns(nCol + 1).ColumnWidth = iColumnWidth
                     .Columns(nCol + 1).WrapText = True
                     ' Autofit runs after the fixed width is set, so the final width can differ
                     ' from 20, 40 or 150.
