@@ -149,7 +149,7 @@ Public Class clsRptAdvIntercoDetails
             sFinPeriod = New SqlClient.SqlParameter("@FinPeriod", SqlDbType.Int)
             sIsJournal = New SqlClient.SqlParameter("@IsJournal", SqlDbType.Int)
             sTracehold = New SqlClient.SqlParameter("@Tracehold", SqlDbType.Decimal)
-            sIsCallFromOther = New SqlClient.SqlParameter("@IsCallOther", SqlDbType.Bit) 'TFS 4601
+            sIsCallFromOther = New SqlClient.SqlParameter("@IsCallOther", SqlDbType.Bit)
             sBookEntityIsReference = New SqlClient.SqlParameter("@BookEntityIsReference", SqlDbType.Bit)
             sDealEntityIsReference = New SqlClient.SqlParameter("@DealEntityIsReference", SqlDbType.Bit)
 

@@ -37,7 +37,6 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
     Private numPercentage As Double
     Private numAmountTransferEquity As Double
 
-    'Ticket #626524
     Private numOriMIAmt As Double
 #End Region
 
