@@ -530,7 +530,7 @@ namespace ChartFX.WinForms
 			{
 				if (this.hoverPane != null)
 					this.RestoreCursor();
-				this.hoverPane = this.core.Panes.a(e.X, e.Y);
+				this.hoverPane = this.core.Panes.FindSplitter(e.X, e.Y);
 				if (this.hoverPane != null)
 				{
 					this.ResetCursorForResize();

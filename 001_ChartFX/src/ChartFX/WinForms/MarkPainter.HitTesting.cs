@@ -132,14 +132,14 @@ namespace ChartFX.WinForms
 				if(null!=ui_object)
 					return ui_object;
 
-				ui_object=this.ud.Panes.a(this,ma_margins,x,y,false);
+				ui_object=this.ud.Panes.HitTest(this,ma_margins,x,y,false);
 				if(null!=ui_object)
 					return ui_object;
 			}
 
 			if(!detectSeries && this.ud.ShouldSerializeTitles())
 			{
-				ui_object=this.ud.Titles.a(this,ma_margins);
+				ui_object=this.ud.Titles.HitTest(this,ma_margins);
 				if(null!=ui_object)
 					return ui_object;
 			}
@@ -160,7 +160,7 @@ namespace ChartFX.WinForms
 			if(null!=ui_object)
 				return ui_object;
 			
-			ui_object = this.ud.Panes.a(this,ma_margins,x,y,true);
+			ui_object = this.ud.Panes.HitTest(this,ma_margins,x,y,true);
 			if(null!=ui_object)
 				return ui_object;
 

@@ -354,7 +354,7 @@ namespace ChartFX.WinForms
 			Rectangle[] pra = this.m_scaleInfo.GetMarginsArray();
 			if (bAxisGallery && !IsStyle(ChartStyles.OnlyChart))
 			{
-				this.ud.Panes.a(this, this.ud.PlotAreaBackground, !this.uj);
+				this.ud.Panes.PaintPanes(this, this.ud.PlotAreaBackground, !this.uj);
 				this.ud.AxesX.UpdateScale(this);
 
 				AxisPaint apPanes = this.uj ? AxisPaintPlain : AxisPaintDefault;
@@ -375,7 +375,7 @@ namespace ChartFX.WinForms
 					apAxes |= AxisPaint.NoBorder;
 					apAxes &= ~AxisPaintMaskB;
 				}
-				ap = this.ud.Panes.a(this, pra, apPanes);
+				ap = this.ud.Panes.ResolveAxisPaint(this, pra, apPanes);
 				ap |= this.ud.AxesX.CollectPaint(this, pra, apAxes);
 
 				if (bShow3D && IsFlag(AttributesFlags.Cluster))
@@ -384,7 +384,7 @@ namespace ChartFX.WinForms
 			}
 
 			if (this.ud.ShouldSerializeTitles())
-				this.ud.Titles.b(this, pra);
+				this.ud.Titles.PaintTitles(this, pra);
 
 			if (this.ud.ShouldSerializeExtensions())
 			{
@@ -404,7 +404,7 @@ namespace ChartFX.WinForms
 					Rectangle[] pra = this.m_scaleInfo.GetMarginsArray();
 					this.ud.AxesX.CollectPaint(this, pra, before);
 					// Contour charts repaint no pane parts in the after pass.
-					this.ud.Panes.a(this, pra, this.uj ? AxisPaint.None : before);
+					this.ud.Panes.ResolveAxisPaint(this, pra, this.uj ? AxisPaint.None : before);
 				}
 				this.DrawRealTimeMarkers();
 			}

@@ -36,7 +36,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>The first pane, in order, whose parts are at the point.</summary>
-		internal IUIObject a(MarkPainter painter, Rectangle[] clipRects, int x, int y, bool skipInside)
+		internal IUIObject HitTest(MarkPainter painter, Rectangle[] clipRects, int x, int y, bool skipInside)
 		{
 			foreach (Pane pane in this)
 			{
@@ -48,14 +48,14 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Paints every pane's background with the adornment, and its axes when asked.</summary>
-		internal void a(MarkPainter painter, IAdornment adornment, bool paintAxes)
+		internal void PaintPanes(MarkPainter painter, IAdornment adornment, bool paintAxes)
 		{
 			foreach (Pane pane in this)
 				pane.PaintPane(painter, adornment, paintAxes);
 		}
 
 		/// <summary>The axis parts the panes' axes paint in this pass, combined.</summary>
-		internal AxisPaint a(MarkPainter painter, Rectangle[] clipRects, AxisPaint axisPaint)
+		internal AxisPaint ResolveAxisPaint(MarkPainter painter, Rectangle[] clipRects, AxisPaint axisPaint)
 		{
 			AxisPaint result = AxisPaint.None;
 			foreach (Pane pane in this)

@@ -10,7 +10,7 @@ namespace ChartFX.WinForms
 		private const int Tolerance = 2;
 
 		/// <summary>The splitter between two neighbouring visible panes at (x, y); null when there is none.</summary>
-		internal static ChartPane a(this PaneCollection panes, int x, int y)
+		internal static ChartPane FindSplitter(this PaneCollection panes, int x, int y)
 		{
 			Pane previous = null;
 			foreach (Pane pane in panes)

@@ -67,7 +67,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>The first title whose band holds the painter's detection point, or null.</summary>
-		internal IUIObject a(MarkPainter painter, Rectangle[] rects)
+		internal IUIObject HitTest(MarkPainter painter, Rectangle[] rects)
 		{
 			foreach (Title title in this)
 			{
@@ -79,7 +79,7 @@ namespace ChartFX.WinForms
 			return null;
 		}
 
-		internal void b(MarkPainter painter, Rectangle[] rects)
+		internal void PaintTitles(MarkPainter painter, Rectangle[] rects)
 		{
 			Paint(painter, rects);
 		}
