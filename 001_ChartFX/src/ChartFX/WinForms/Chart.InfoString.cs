@@ -135,11 +135,11 @@ namespace ChartFX.WinForms
 							break;
 						case 'L':
 							if (pointAttributes != null) {
-								PointAttributes pointAttr = pointAttributes.a(series, point);
+								PointAttributes pointAttr = pointAttributes.FindStored(series, point);
 								if (pointAttr != null)
 									text = pointAttr.Text;
 								if (text == null) {
-									pointAttr = pointAttributes.a(-1, point);
+									pointAttr = pointAttributes.FindStored(-1, point);
 									if (pointAttr != null)
 										text = pointAttr.Text;
 								}

@@ -214,7 +214,7 @@ namespace ChartFX.WinForms
 			// true, the lookup goes through the general resolution path.
 			if ( !fallback)
 				return this.attributes.GetAttribute(attributeCode);
-			return this.a( attributeCode, -1, -1, this);
+			return this.ResolveAttribute( attributeCode, -1, -1, this);
 		}
 
 		/// <summary>
@@ -269,7 +269,7 @@ namespace ChartFX.WinForms
 			}
 			// The cached fields in attributes must be refreshed right after the switch, or they
 			// keep the previous gallery's type and properties.
-			this.a( gallery, galleryIndex, galleryType, galleryTypeEx);
+			this.SetGallery( gallery, galleryIndex, galleryType, galleryTypeEx);
 			this.SyncGalleryAttributes();
 			if ( !suppressActivation && this.GalleryTypeEx != null)
 			{
@@ -288,7 +288,7 @@ namespace ChartFX.WinForms
 			this.galleryTypes[ (int)gallery -1] = galleryType;
 			if ( select)
 			{
-				this.a( gallery, (int)gallery, galleryType, galleryType as IGalleryTypeEx);
+				this.SetGallery( gallery, (int)gallery, galleryType, galleryType as IGalleryTypeEx);
 				this.SyncGalleryAttributes();
 			}
 		}
@@ -517,16 +517,16 @@ namespace ChartFX.WinForms
 				}
 				for ( i = 0; i < numSeries; i++, first++)
 				{
-					this.chart.GetSeriesAttributes( first).a( gallery, galleryIndex, galleryType, galleryTypeEx);
+					this.chart.GetSeriesAttributes( first).SetGallery( gallery, galleryIndex, galleryType, galleryTypeEx);
 				}
 				for ( ; i < oldNumSeries; i++, first++)
 				{
-					this.chart.GetSeriesAttributes( first).a( Gallery.Lines, 1, null, null);
+					this.chart.GetSeriesAttributes( first).SetGallery( Gallery.Lines, 1, null, null);
 				}
 			}
 			else if ( series != -1)
 			{
-				target.a( gallery, galleryIndex, galleryType, galleryTypeEx);
+				target.SetGallery( gallery, galleryIndex, galleryType, galleryTypeEx);
 			}
 			// After spreading a non-XY gallery while the global gallery is XY and X values exist,
 			// the global gallery is switched too. updateLevel is raised so this internal change

@@ -61,14 +61,14 @@ namespace ChartFX.WinForms
 		{
 			if (!fallback)
 				return store.GetAttribute(attributeCode);
-			return a(attributeCode, series, point, this);
+			return ResolveAttribute(attributeCode, series, point, this);
 		}
 
 		/// <summary>
 		/// The general resolution path for the point (series, point) asked for by requester: the
 		/// requester's own value, then the value set on the series, then the chart's global one.
 		/// </summary>
-		internal object a(AttributeCode attributeCode, int series, int point, object requester)
+		internal object ResolveAttribute(AttributeCode attributeCode, int series, int point, object requester)
 		{
 			PointAttributes own = requester as PointAttributes;
 			if (own != null && own.IsSet(attributeCode))

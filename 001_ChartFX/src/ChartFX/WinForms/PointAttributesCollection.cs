@@ -28,7 +28,7 @@ namespace ChartFX.WinForms
 		{
 			get
 			{
-				PointAttributes attributes = a(series, point);
+				PointAttributes attributes = FindStored(series, point);
 				if (attributes == null)
 				{
 					attributes = new PointAttributes(ambient, series);
@@ -58,7 +58,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>The attributes stored for exactly this series and point, or null.</summary>
-		internal PointAttributes a(int series, int point)
+		internal PointAttributes FindStored(int series, int point)
 		{
 			PointAttributes attributes;
 			items.TryGetValue(Key(series, point), out attributes);
@@ -67,7 +67,7 @@ namespace ChartFX.WinForms
 
 		internal PointAttributes FindPoint(int series, int point)
 		{
-			return a(series, point);
+			return FindStored(series, point);
 		}
 
 		/// <summary>
@@ -77,12 +77,12 @@ namespace ChartFX.WinForms
 		internal bool ApplyAttributesAt(int series, int point, AttributesBase attrs)
 		{
 			bool applied = false;
-			PointAttributes all = a(-1, point);
+			PointAttributes all = FindStored(-1, point);
 			if (all != null)
 				applied |= all.Apply(attrs);
 			if (series != -1)
 			{
-				PointAttributes own = a(series, point);
+				PointAttributes own = FindStored(series, point);
 				if (own != null)
 					applied |= own.Apply(attrs);
 			}

@@ -61,8 +61,8 @@ namespace ChartFX.WinForms
 				if ( pac != null && p != -1 )
 				{
 					if ( s != -1 )
-						pa[i++] = pac.a(s, p);
-					pa[i++] = pac.a(-1, p);
+						pa[i++] = pac.FindStored(s, p);
+					pa[i++] = pac.FindStored(-1, p);
 				}
 				if ( sc != null && s != -1 )
 					pa[i++] = sc.GetSeriesAt(s);
@@ -413,7 +413,7 @@ namespace ChartFX.WinForms
 					}
 				}
 			}
-			return ((PointAttributes)m_chart.AllSeries).a(attributeCode, m_s, m_p, this);
+			return ((PointAttributes)m_chart.AllSeries).ResolveAttribute(attributeCode, m_s, m_p, this);
 		}
 
 		#endregion Attributes
@@ -436,7 +436,7 @@ namespace ChartFX.WinForms
 
 			if (m_chart.ShouldSerializePoint() && m_chart.Highlight.IgnorePointAttributes == false)
 			{
-				PointAttributes pa = m_chart.Points.a(s, p);
+				PointAttributes pa = m_chart.Points.FindStored(s, p);
 				if (pa != null)
 				{
 					e.Resolver = new PointAttributesResolver(m_chart, pa);

@@ -143,7 +143,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Gives the series its own gallery, with the type object that draws it.</summary>
-		internal void a(Gallery gallery, int galleryIndex, IGalleryType galleryType, IGalleryTypeEx galleryTypeEx)
+		internal void SetGallery(Gallery gallery, int galleryIndex, IGalleryType galleryType, IGalleryTypeEx galleryTypeEx)
 		{
 			store.galleryType = galleryType;
 			store.galleryTypeEx = galleryTypeEx;

@@ -488,7 +488,7 @@ namespace ChartFX.WinForms.Internal.Highlight
 
                 // A point is highlighted when its attributes are the same object as the selected
                 // ones. Points sharing that attributes object light up together.
-                pointAttr = _chart.Points.a(info.Series, info.Point);
+                pointAttr = _chart.Points.FindStored(info.Series, info.Point);
                 if (pointAttr == _attributes)
                 {
                     return HighlightState.Highlighted;
