@@ -26,7 +26,7 @@ namespace ChartFX.WinForms
 
 		private Chart m_chart;
 		private readonly IAmbient m_ambient;
-		private PointAttributes[] pa;
+		private PointAttributes[] m_pointAttributes;
 		private int m_s;
 		private int m_p;
 
@@ -56,16 +56,16 @@ namespace ChartFX.WinForms
 			if ( pac != null || sc != null )
 			{
 				int i = 0;
-				pa = new PointAttributes[3];
+				m_pointAttributes = new PointAttributes[3];
 				// put attribute objects in priority order
 				if ( pac != null && p != -1 )
 				{
 					if ( s != -1 )
-						pa[i++] = pac.FindStored(s, p);
-					pa[i++] = pac.FindStored(-1, p);
+						m_pointAttributes[i++] = pac.FindStored(s, p);
+					m_pointAttributes[i++] = pac.FindStored(-1, p);
 				}
 				if ( sc != null && s != -1 )
-					pa[i++] = sc.GetSeriesAt(s);
+					m_pointAttributes[i++] = sc.GetSeriesAt(s);
 			}
 		}
 		#endregion Constructors
@@ -366,11 +366,11 @@ namespace ChartFX.WinForms
 		{
 			int i;
 		
-			if ( pa != null )
+			if ( m_pointAttributes != null )
 			{
-				for ( i = 0; i < pa.Length; i++ )
+				for ( i = 0; i < m_pointAttributes.Length; i++ )
 				{
-					PointAttributes o  = pa[i];
+					PointAttributes o  = m_pointAttributes[i];
 					if ( o != null )
 					{
 						// call priority object to get what is supposed to be
@@ -400,11 +400,11 @@ namespace ChartFX.WinForms
 
 		public object GetAttribute(AttributeCode attributeCode)
 		{
-			if ( pa != null )
+			if ( m_pointAttributes != null )
 			{
-				for ( int i = 0; i < pa.Length; i++ )
+				for ( int i = 0; i < m_pointAttributes.Length; i++ )
 				{
-					PointAttributes o = pa[i];
+					PointAttributes o = m_pointAttributes[i];
 					if ( o != null )
 					{
 						Object t = o.GetAttribute( attributeCode, false );
