@@ -166,10 +166,10 @@ namespace ChartFX.WinForms
                 int count = 0;
                 if (col != null)
                     count = col.Count;
-                this.vf = count;
-				vd = scaleInfo.m_rcChart;
-				vg = col;
-				vh = scaleInfo;
+                this.m_paneCount = count;
+				m_bounds = scaleInfo.m_rcChart;
+				m_paneCollection = col;
+				m_paneScale = scaleInfo;
 				Reset();
 			}
 
@@ -180,20 +180,20 @@ namespace ChartFX.WinForms
 
 			object IEnumerator.Current
 			{
-				get { return vd; }
+				get { return m_bounds; }
 			}
 
 			public bool MoveNext()
 			{
-				while (++vc < vf)
+				while (++m_paneIndex < m_paneCount)
 				{
 					// This is only reached when there are no panes, and it yields the chart area
-					// that the constructor stored in vd.
-					if (vf <= 0)
+					// that the constructor stored in m_bounds.
+					if (m_paneCount <= 0)
 						return true;
-					ve = vg[vc];
-					vd = ve.GetInnerBounds(vh);
-					if (ve.Proportion != 0)
+					m_pane = m_paneCollection[m_paneIndex];
+					m_bounds = m_pane.GetInnerBounds(m_paneScale);
+					if (m_pane.Proportion != 0)
 						return true;
 				}
 				return false;
@@ -202,17 +202,17 @@ namespace ChartFX.WinForms
 			public void Reset()
 			{
                 // With no panes, starting at -2 allows exactly one pass through the loop.
-                vc = (vf != 0) ? -1 : -2;
+                m_paneIndex = (m_paneCount != 0) ? -1 : -2;
 			}
 
 			public Pane CurrentPane()
 			{
-				return ve;
+				return m_pane;
 			}
 
 			public int Index()
 			{
-				return vc;
+				return m_paneIndex;
 			}
 		}
 		#endregion

@@ -6,14 +6,14 @@ namespace ChartFX.WinForms
 	{
 		private partial class PaneEnumerator
 		{
-			// The pane being visited (vc its index, ve the pane, vd its inner bounds) out of vf panes of the
-			// collection vg, laid out by the scale vh.
-			private int vc;
-			private int vf;
-			private Rectangle vd;
-			private Pane ve;
-			private PaneCollection vg;
-			private ChartFX.WinForms.Internal.ScaleInfoBase vh;
+			// The pane being visited (its index, the pane and its inner bounds) out of the panes of the
+			// collection, laid out by the scale.
+			private int m_paneIndex;
+			private int m_paneCount;
+			private Rectangle m_bounds;
+			private Pane m_pane;
+			private PaneCollection m_paneCollection;
+			private ChartFX.WinForms.Internal.ScaleInfoBase m_paneScale;
 		}
 	}
 }
