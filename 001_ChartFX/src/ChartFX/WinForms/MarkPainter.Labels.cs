@@ -48,7 +48,7 @@ namespace ChartFX.WinForms {
 			// Pushes the label clear of the marker by markerSize+1 along the label's rotation;
 			// e.g. at 90 degrees with size 4, dx is -5 and dy 0. Only Near and Far line alignments
 			// move it; Center keeps the offset.
-			if(uy==null && (m_dwTypeProp & ChartFX.WinForms.Internal.GalleryProp.Marker)!=0 && m_attributesThis.markerShape!=MarkerShape.None)
+			if(LabelOrganizer==null && (m_dwTypeProp & ChartFX.WinForms.Internal.GalleryProp.Marker)!=0 && m_attributesThis.markerShape!=MarkerShape.None)
 			{
 				if(angle==0)
 				{
@@ -112,28 +112,28 @@ namespace ChartFX.WinForms {
 			System.Drawing.Point[] polygon;
 			System.Drawing.Rectangle bounds;
 			int margin;
-			if(uy!=null)
+			if(LabelOrganizer!=null)
 			{
 				if((m_dwTypeProp & ChartFX.WinForms.Internal.GalleryProp.Marker)!=0 && m_attributesThis.markerShape!=MarkerShape.None)margin=m_attributesThis.markerSize+1;
 				else margin=0;
-				uy.AddLabel(drawText, text, point, margin, m_labelFont, un, uo);
+				LabelOrganizer.AddLabel(drawText, text, point, margin, m_labelFont, LabelBackBrush, LabelBorderPen);
 				return;
 			}
 			// CurrentObject is cleared while the label is drawn and restored afterwards.
 			currentObject=m_gx.CurrentObject;
 			m_gx.CurrentObject=null;
-			if(un!=null||uo!=null)
+			if(LabelBackBrush!=null||LabelBorderPen!=null)
 			{
 				polygon=drawText.GetTextBounds(m_gx,m_labelFont,text,point, out bounds);
 				if(polygon!=null)
 				{
-					if(un!=null)m_gx.FillPolygon(un,polygon);
-					if(uo!=null)m_gx.DrawPolygon(uo,polygon);
+					if(LabelBackBrush!=null)m_gx.FillPolygon(LabelBackBrush,polygon);
+					if(LabelBorderPen!=null)m_gx.DrawPolygon(LabelBorderPen,polygon);
 				}
 				else
 				{
-					if(un!=null)m_gx.FillRectangle(un,bounds);
-					if(uo!=null)m_gx.DrawRectangle(uo,bounds);
+					if(LabelBackBrush!=null)m_gx.FillRectangle(LabelBackBrush,bounds);
+					if(LabelBorderPen!=null)m_gx.DrawRectangle(LabelBorderPen,bounds);
 				}
 			}
 			drawText.DrawString(m_gx,m_labelFont,text,point);
