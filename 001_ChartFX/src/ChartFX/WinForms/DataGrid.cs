@@ -378,7 +378,7 @@ namespace ChartFX.WinForms
         case Keys.Escape:
           e.Handled = true;
           if (verticalState.highlightIndex != -1)
-            highlightAttributes.a(-1);
+            highlightAttributes.Lock(-1);
           verticalState.highlightIndex = horizontalState.highlightIndex = -1;
           ambient.SetFocus();
           break;
@@ -553,7 +553,7 @@ namespace ChartFX.WinForms
       // Closing the editor ends highlight locking, clears the edit indices and unhooks the
       // handlers before the TextBox is removed.
       if (verticalState.highlightIndex != -1)
-        highlightAttributes.a(-1);
+        highlightAttributes.Lock(-1);
 
       verticalState.highlightIndex = horizontalState.highlightIndex = -1;
 
@@ -585,10 +585,10 @@ namespace ChartFX.WinForms
       {
         int series, point;
         this.GetVisibleRange(verticalState.highlightIndex, horizontalState.highlightIndex, out series, out point);
-        this.highlightAttributes.a(ambient as Chart, series, point);
+        this.highlightAttributes.HighlightPoint(ambient as Chart, series, point);
       }
       else
-        this.highlightAttributes.g();
+        this.highlightAttributes.ClearHighlight();
     }
 
     private bool BeginEdit()
@@ -598,7 +598,7 @@ namespace ChartFX.WinForms
       if (verticalState.highlightIndex < 0 || horizontalState.highlightIndex < 0)
         return false;
 
-      this.highlightAttributes.a(1);
+      this.highlightAttributes.Lock(1);
 
       control = new TextBox();
       Axis xAssignedAxis;
@@ -1347,7 +1347,7 @@ namespace ChartFX.WinForms
       // A highlight index of -1 means no editor is open. While editing, hover highlighting is
       // turned off.
       if (this.verticalState.highlightIndex == -1)
-        this.highlightAttributes.a (e, (IHighlightSource)this);
+        this.highlightAttributes.OnMouseMove (e, (IHighlightSource)this);
 
       return false;
     }
@@ -1364,7 +1364,7 @@ namespace ChartFX.WinForms
       }
 
       if (this.verticalState.highlightIndex == -1)
-        this.highlightAttributes.b (e, (IHighlightSource)this);
+        this.highlightAttributes.OnMouseUp (e, (IHighlightSource)this);
 
       return false;
     }
@@ -1376,19 +1376,19 @@ namespace ChartFX.WinForms
         return;
 
       if (this.verticalState.highlightIndex == -1)
-        this.highlightAttributes.b ((IHighlightSource)this);
+        this.highlightAttributes.OnMouseLeave ((IHighlightSource)this);
     }
 
     void IDockableBarMouse.OnMouseEnter() 
     {
       if (this.verticalState.highlightIndex == -1)
-        ((HighlightLegendAttributes)highlightAttributes).a((IHighlightSource)this);
+        ((HighlightLegendAttributes)highlightAttributes).OnMouseEnter((IHighlightSource)this);
     }
 
     void IDockableBarMouse.OnMouseHover() 
     {
       if (this.verticalState.highlightIndex == -1)
-        highlightAttributes.c((IHighlightSource)this);
+        highlightAttributes.OnMouseHover((IHighlightSource)this);
     }
 
     void IDockableBarMouse.OnCancel()
@@ -1462,7 +1462,7 @@ namespace ChartFX.WinForms
 					break;
         case BarEvent.VisibleChanged:
           if (highlightAttributes != null)
-            highlightAttributes.a((bool) param);
+            highlightAttributes.SetVisible((bool) param);
           RequestRepaint(RepaintFlags.Layout);
           break;
       }
@@ -2400,7 +2400,7 @@ namespace ChartFX.WinForms
       HighlightModes mode = args.Mode;
       if ((mode & HighlightModes.GlobalChange) != 0)
       {
-        this.highlightAttributes.a(mode);
+        this.highlightAttributes.OnModeChanged(mode);
         return;
       }
 

@@ -66,7 +66,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>A hidden bar stops hearing the highlight events; shown again, it hears them.</summary>
-		internal void a(bool visible)
+		internal void SetVisible(bool visible)
 		{
 			this.visible = visible;
 			if (visible)
@@ -97,7 +97,7 @@ namespace ChartFX.WinForms
 		/// <summary>
 		/// A change of the whole highlight (its mode or look) repaints the bar.
 		/// </summary>
-		internal void a(HighlightModes mode)
+		internal void OnModeChanged(HighlightModes mode)
 		{
 			DockableBar bar = target as DockableBar;
 			if (bar != null)
@@ -108,7 +108,7 @@ namespace ChartFX.WinForms
 
 		#region Mouse
 
-		internal void a(MouseEventArgs e, IHighlightSource source)
+		internal void OnMouseMove(MouseEventArgs e, IHighlightSource source)
 		{
 			IHighlightManager manager = HighlightManager;
 			if (manager != null)
@@ -119,7 +119,7 @@ namespace ChartFX.WinForms
 		/// A left click ends the highlight and ignores the source until the mouse moves on, as a
 		/// click on the chart does.
 		/// </summary>
-		internal void b(MouseEventArgs e, IHighlightSource source)
+		internal void OnMouseUp(MouseEventArgs e, IHighlightSource source)
 		{
 			IHighlightManager manager = HighlightManager;
 			if (manager == null || e.Button != MouseButtons.Left)
@@ -128,21 +128,21 @@ namespace ChartFX.WinForms
 			manager.Ignore(source);
 		}
 
-		internal void a(IHighlightSource source)
+		internal void OnMouseEnter(IHighlightSource source)
 		{
 			IHighlightManager manager = HighlightManager;
 			if (manager != null)
 				manager.OnMouseEnter(source);
 		}
 
-		internal void b(IHighlightSource source)
+		internal void OnMouseLeave(IHighlightSource source)
 		{
 			IHighlightManager manager = HighlightManager;
 			if (manager != null)
 				manager.OnMouseLeave(source);
 		}
 
-		internal void c(IHighlightSource source)
+		internal void OnMouseHover(IHighlightSource source)
 		{
 			IHighlightManager manager = HighlightManager;
 			if (manager != null && control != null)
@@ -154,14 +154,14 @@ namespace ChartFX.WinForms
 		#region Lock
 
 		/// <summary>Holds (1) or releases (-1) the current highlight.</summary>
-		internal int a(int lockCount)
+		internal int Lock(int lockCount)
 		{
 			IHighlightManager manager = HighlightManager;
 			return manager == null ? 0 : manager.Lock(lockCount);
 		}
 
 		/// <summary>Highlights one point of a series (point -1: the whole series) at once.</summary>
-		internal void a(Chart chart, int series, int point)
+		internal void HighlightPoint(Chart chart, int series, int point)
 		{
 			IHighlightManager manager = HighlightManager;
 			if (manager == null || chart == null)
@@ -172,7 +172,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Removes the highlight this bar set.</summary>
-		internal void g()
+		internal void ClearHighlight()
 		{
 			IHighlightManager manager = HighlightManager;
 			if (manager != null)

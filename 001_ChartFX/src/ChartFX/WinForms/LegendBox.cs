@@ -164,7 +164,7 @@ namespace ChartFX.WinForms
                 case BarEvent.VisibleChanged:
                     if (this.highlight != null)
                     {
-                        this.highlight.a((bool) param);
+                        this.highlight.SetVisible((bool) param);
                     }
                     this.RequestRepaint(RepaintFlags.RedrawFrame);
                     break;
@@ -276,29 +276,29 @@ namespace ChartFX.WinForms
 
         bool IDockableBarMouse.OnMouseMove(MouseEventArgs e)
         {
-            this.highlight.a(e, this);
+            this.highlight.OnMouseMove(e, this);
             return false;
         }
 
         bool IDockableBarMouse.OnMouseUp(MouseEventArgs e)
         {
-            this.highlight.b(e, this);
+            this.highlight.OnMouseUp(e, this);
             return false;
         }
 
         void IDockableBarMouse.OnMouseLeave()
         {
-            this.highlight.b(this);
+            this.highlight.OnMouseLeave(this);
         }
 
         void IDockableBarMouse.OnMouseEnter()
         {
-            this.highlight.a(this);
+            this.highlight.OnMouseEnter(this);
         }
 
         void IDockableBarMouse.OnMouseHover()
         {
-            this.highlight.c(this);
+            this.highlight.OnMouseHover(this);
         }
 
         void IDockableBarMouse.OnCancel()
@@ -330,7 +330,7 @@ namespace ChartFX.WinForms
             }
             else
             {
-                this.highlight.a(mode);
+                this.highlight.OnModeChanged(mode);
             }
         }
 
