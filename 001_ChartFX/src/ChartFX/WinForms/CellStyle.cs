@@ -12,35 +12,35 @@ namespace ChartFX.WinForms
 	internal sealed class CellStyle : IDisposable
 	{
 		/// <summary>The font of a highlighted cell.</summary>
-		internal Font c;
+		internal Font font;
 		/// <summary>The text colour of a highlighted cell.</summary>
-		internal Color d;
+		internal Color textColor;
 		/// <summary>The fill of a highlighted cell, or null.</summary>
-		internal Brush aal;
+		internal Brush fill;
 		/// <summary>The outline of a highlighted cell, or null.</summary>
-		internal Pen b;
+		internal Pen outline;
 		/// <summary>The highlight manager.</summary>
-		internal IHighlightManager f;
+		internal IHighlightManager highlightManager;
 		/// <summary>Whether the cells that are not highlighted are dimmed.</summary>
-		internal bool g;
+		internal bool dimmed;
 
 		internal CellStyle(IHighlightManager manager)
 		{
-			f = manager;
-			g = (manager.Mode & HighlightModes.Dimmed) != 0;
+			highlightManager = manager;
+			dimmed = (manager.Mode & HighlightModes.Dimmed) != 0;
 		}
 
 		public void Dispose()
 		{
-			if (aal != null)
+			if (fill != null)
 			{
-				aal.Dispose();
-				aal = null;
+				fill.Dispose();
+				fill = null;
 			}
-			if (b != null)
+			if (outline != null)
 			{
-				b.Dispose();
-				b = null;
+				outline.Dispose();
+				outline = null;
 			}
 		}
 	}

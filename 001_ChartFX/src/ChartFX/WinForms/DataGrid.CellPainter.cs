@@ -60,8 +60,8 @@ namespace ChartFX.WinForms
 				else
 				{
 					this.style = new CellStyle(owner.highlightAttributes.HighlightManager);
-					this.style.c = this.font;
-					owner.highlightAttributes.a(this.style);
+					this.style.font = this.font;
+					owner.highlightAttributes.ApplySelectionColors(this.style);
 				}
 				this.pointInfo = new SeriesPointInfo();
 				this.pointInfo.ForcePoint = true;
@@ -110,13 +110,13 @@ namespace ChartFX.WinForms
 				{
 					this.pointInfo.Series = series;
 					this.pointInfo.Point = point;
-					highlightState = this.style.f.GetState(this.highlightType, this.pointInfo);
+					highlightState = this.style.highlightManager.GetState(this.highlightType, this.pointInfo);
 					if (highlightState == HighlightState.Highlighted)
 					{
 						styleChanged = true;
 						DataGrid.DrawStyledCell(this.graphics, bounds, ref this.font, ref this.color, this.style);
 					}
-					else if (highlightState == HighlightState.Dimmed && this.style.g)
+					else if (highlightState == HighlightState.Dimmed && this.style.dimmed)
 					{
 						styleChanged = true;
 						dimmed = true;

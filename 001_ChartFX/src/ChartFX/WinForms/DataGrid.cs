@@ -2031,9 +2031,9 @@ namespace ChartFX.WinForms
 
     private static void DrawStyledCell(IGraphicsEx gx, Rectangle bounds, ref Font font, ref Color textColor, CellStyle style)
     {
-      font = style.c;
-      textColor = style.d;
-      FillAndOutline(gx, bounds, style.aal, style.b);
+      font = style.font;
+      textColor = style.textColor;
+      FillAndOutline(gx, bounds, style.fill, style.outline);
     }
 
     private static void FillAndOutline(IGraphicsEx gx, Rectangle bounds, Brush brush, Pen pen)

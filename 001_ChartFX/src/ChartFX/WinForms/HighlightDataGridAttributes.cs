@@ -39,10 +39,10 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Gives a highlighted cell the system's selection colours.</summary>
-		internal void a(CellStyle style)
+		internal void ApplySelectionColors(CellStyle style)
 		{
-			style.d = SystemColors.HighlightText;
-			style.aal = new SolidBrush(SystemColors.Highlight);
+			style.textColor = SystemColors.HighlightText;
+			style.fill = new SolidBrush(SystemColors.Highlight);
 		}
 
 		internal override void Serialize(bool storing, IPersistBase persist)
