@@ -71,7 +71,7 @@ namespace ChartFX.WinForms
 			}
 
 			/// <summary>Monochrome painting: black lines and plain gray stripes.</summary>
-			internal bool d
+			internal bool Monochrome
 			{
 				get { return this.monochrome; }
 			}
@@ -81,7 +81,7 @@ namespace ChartFX.WinForms
 			/// state is asked for, their text colour, the colour of the alternate rows or columns
 			/// (Color.Empty: the same) and the text alignment.
 			/// </summary>
-			internal void a(HighlightType type, System.Drawing.Color textColor, System.Drawing.Color alternateColor, System.Drawing.StringAlignment alignment)
+			internal void BeginGroup(HighlightType type, System.Drawing.Color textColor, System.Drawing.Color alternateColor, System.Drawing.StringAlignment alignment)
 			{
 				this.DisposeTexts();
 				this.highlightType = type;

@@ -1636,10 +1636,10 @@ namespace ChartFX.WinForms
 
     private void PaintInterlacedRows(IGraphicsEx gx, ref CellPainter a)
     {
-      Brush lineBrush = new SolidBrush(a.d ? Color.Black : HorizontalGridColor);
+      Brush lineBrush = new SolidBrush(a.Monochrome ? Color.Black : HorizontalGridColor);
       Brush altBrush = null;
       if (interlaced == Interlaced.Horizontal)
-        altBrush = new SolidBrush(a.d ? Color.LightGray : BackColorDataAlternate);
+        altBrush = new SolidBrush(a.Monochrome ? Color.LightGray : BackColorDataAlternate);
 
       Rectangle rcline = new Rectangle(gridRect.X, 0, contentRect.Width + (contentRect.X - gridRect.X), 1);
       Rectangle rlineLok = new Rectangle(gridRect.X, contentRect.Y, verticalState.CellSize, rowHeight);
@@ -1675,10 +1675,10 @@ namespace ChartFX.WinForms
 
     private void PaintInterlacedColumns(IGraphicsEx gx, ref CellPainter a)
     {
-      Brush lineBrush = new SolidBrush(a.d ? Color.Black : VerticalGridColor);
+      Brush lineBrush = new SolidBrush(a.Monochrome ? Color.Black : VerticalGridColor);
       Brush altBrush = null;
       if (interlaced == Interlaced.Vertical)
-        altBrush = new SolidBrush(a.d ? Color.LightGray : BackColorDataAlternate);
+        altBrush = new SolidBrush(a.Monochrome ? Color.LightGray : BackColorDataAlternate);
 
       Rectangle rcol = new Rectangle(gridRect.X, contentRect.Y, 1, contentRect.Height + 1);
       gx.FillRectangle(lineBrush, rcol);
@@ -1733,7 +1733,7 @@ namespace ChartFX.WinForms
 
       StringAlignment alignment = ambient.RightToLeft ? StringAlignment.Far : StringAlignment.Near;
       Color c = interlaced == Interlaced.Horizontal ? TextColorDataAlternate : Color.Empty;
-      a.a(isVertical ? HighlightType.Point : HighlightType.Series, TextColorData, c, alignment);
+      a.BeginGroup(isVertical ? HighlightType.Point : HighlightType.Series, TextColorData, c, alignment);
 
       if (isVertical)
         sc.m_currentPoint += sc.m_pointSign * offset;
@@ -1780,7 +1780,7 @@ namespace ChartFX.WinForms
       bool drawLine = horizontalState.labels.DrawLine(sc);
       int n = horizontalState.ScrollOffset;
 
-      a.a(isVertical ? HighlightType.Series : HighlightType.Point, TextColorHeader, Color.Empty, StringAlignment.Center);
+      a.BeginGroup(isVertical ? HighlightType.Series : HighlightType.Point, TextColorHeader, Color.Empty, StringAlignment.Center);
 
       if (isVertical)
         sc.m_currentSeries += sc.m_seriesSign * offset;
@@ -1822,7 +1822,7 @@ namespace ChartFX.WinForms
       int firstSeries = this.GetColumnOffset(verticalState.ScrollOffset, true);
 
       Color c = interlaced != Interlaced.None ? TextColorDataAlternate : Color.Empty;
-      a.a(HighlightType.SeriesPoint, TextColorData, c, StringAlignment.Far);
+      a.BeginGroup(HighlightType.SeriesPoint, TextColorData, c, StringAlignment.Far);
 
       int seriesIndex = firstSeries;
       Rectangle vp = contentRect;
