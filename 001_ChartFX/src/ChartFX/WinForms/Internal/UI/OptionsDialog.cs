@@ -141,36 +141,36 @@ namespace ChartFX.WinForms.Internal.UI
 
 			// This is called before any property lookup, so the "$this" entries apply to the form
 			// itself.
-			resources.b("$this");
+			resources.SetComponentName("$this");
 			ApplyControlProperties(resources,(Control)form);
-			object value= resources.c("AutoScaleBaseSize");
+			object value= resources.GetObject("AutoScaleBaseSize");
 			if (value != null)
 				form.AutoScaleDimensions= ((System.Drawing.SizeF)((System.Drawing.Size)(value)));
-			value= resources.c("AutoScroll");
+			value= resources.GetObject("AutoScroll");
 			if (value != null)
 				form.AutoScroll= ((bool)(value));
-			value= resources.c("AutoScrollMargin");
+			value= resources.GetObject("AutoScrollMargin");
 			if (value != null)
 				form.AutoScrollMargin= ((System.Drawing.Size)(value));
-			value= resources.c("AutoScrollMinSize");
+			value= resources.GetObject("AutoScrollMinSize");
 			if (value != null)
 				form.AutoScrollMinSize= ((System.Drawing.Size)(value));
-			value= resources.c("BackgroundImage");
+			value= resources.GetObject("BackgroundImage");
 			if (value != null)
 				form.BackgroundImage= ((System.Drawing.Image)(value));
-			value= resources.c("ClientSize");
+			value= resources.GetObject("ClientSize");
 			if (value != null)
 				form.ClientSize= ((System.Drawing.Size)(value));
-			value= resources.c("Icon");
+			value= resources.GetObject("Icon");
 			if (value != null)
 				form.Icon= ((System.Drawing.Icon)(value));
-			value= resources.c("MaximumSize");
+			value= resources.GetObject("MaximumSize");
 			if (value != null)
 				form.MaximumSize= ((System.Drawing.Size)(value));
-			value= resources.c("MinimumSize");
+			value= resources.GetObject("MinimumSize");
 			if (value != null)
 				form.MinimumSize= ((System.Drawing.Size)(value));
-			value= resources.c("StartPosition");
+			value= resources.GetObject("StartPosition");
 			if (value != null)
 				form.StartPosition= ((System.Windows.Forms.FormStartPosition)(value));
 			#endregion
@@ -179,49 +179,49 @@ namespace ChartFX.WinForms.Internal.UI
 		{
 			#region OptionsDialog.Control Definition
 
-			object value= resources.c("Location");
+			object value= resources.GetObject("Location");
 			if (value != null)
 				control.Location= ((System.Drawing.Point)(value));
-			value= resources.c("Size");
+			value= resources.GetObject("Size");
 			if (value != null)
 				control.Size= ((System.Drawing.Size)(value));
-			value= resources.c("TabIndex");
+			value= resources.GetObject("TabIndex");
 			if (value != null)
 				control.TabIndex= ((int)(value));
 			// Accessible strings are always assigned, even when null, whereas Text is assigned
 			// only when the resources supply it.
-			control.AccessibleDescription= resources.gs("AccessibleDescription");
-			control.AccessibleName= resources.gs("AccessibleName");
-			string text= resources.gs("Text");
+			control.AccessibleDescription= resources.GetString("AccessibleDescription");
+			control.AccessibleName= resources.GetString("AccessibleName");
+			string text= resources.GetString("Text");
 			if (text != null)
 				control.Text= text;
-			value= resources.c("Anchor");
+			value= resources.GetObject("Anchor");
 			if (value != null)
 				control.Anchor= ((System.Windows.Forms.AnchorStyles)(value));
-			value= resources.c("Cursor");
+			value= resources.GetObject("Cursor");
 			if (value != null)
 				control.Cursor= ((System.Windows.Forms.Cursor)(value));
-			value= resources.c("Dock");
+			value= resources.GetObject("Dock");
 			if (value != null)
 				control.Dock= ((System.Windows.Forms.DockStyle)(value));
-			value= resources.c("Enabled");
+			value= resources.GetObject("Enabled");
 			if (value != null)
 				control.Enabled= ((bool)(value));
-			value= resources.c("Font");
+			value= resources.GetObject("Font");
 			if (value != null)
 				control.Font= ((System.Drawing.Font)(value));
-			value= resources.c("ImeMode");
+			value= resources.GetObject("ImeMode");
 			if (value != null)
 				control.ImeMode= ((System.Windows.Forms.ImeMode)(value));
-			value= resources.c("RightToLeft");
+			value= resources.GetObject("RightToLeft");
 			if (value != null)
 				control.RightToLeft= ((System.Windows.Forms.RightToLeft)(value));
-			value= resources.c("Visible");
+			value= resources.GetObject("Visible");
 			if (value != null)
 				control.Visible= ((bool)(value));
 			// The control name comes from the resource context after the properties have been
 			// applied.
-			control.Name= resources.d;
+			control.Name= resources.ComponentName;
 			// Resource positions and sizes are in 96-DPI units, which is why the form's
 			// AutoScaleDimensions is 96x96. At any other DPI the control is scaled by the ratio.
 			// For example, at 144 DPI the scale is 1.5, so a 75x23 button becomes about 112x34. At
@@ -240,9 +240,9 @@ namespace ChartFX.WinForms.Internal.UI
 			GroupBox ctrl= new GroupBox();
 			// b(name) is called before ApplyControlProperties on every factory path. Each factory
 			// follows this order.
-			resources.b(name);
+			resources.SetComponentName(name);
 			ApplyControlProperties(resources,(Control)ctrl);
-			object value= resources.c("BackgroundImage");
+			object value= resources.GetObject("BackgroundImage");
 			if (value != null)
 				ctrl.BackgroundImage= ((System.Drawing.Image)(value));
 			// Group boxes and picture boxes are never tab stops, whatever the resources say.
@@ -260,23 +260,23 @@ namespace ChartFX.WinForms.Internal.UI
 			#region OptionsDialog.Label Definition
 
 			Label ctrl= new Label();
-			resources.b(name);
+			resources.SetComponentName(name);
 			// AutoSize is applied before the shared properties, so a Size from the resources is
 			// set after auto-sizing has been configured.
-			object value= resources.c("AutoSize");
+			object value= resources.GetObject("AutoSize");
 			if (value != null)
 				ctrl.AutoSize= ((bool)(value));
 			ApplyControlProperties(resources,(Control)ctrl);
-			value= resources.c("Image");
+			value= resources.GetObject("Image");
 			if (value != null)
 				ctrl.Image= ((System.Drawing.Image)(value));
-			value= resources.c("ImageAlign");
+			value= resources.GetObject("ImageAlign");
 			if (value != null)
 				ctrl.ImageAlign= ((System.Drawing.ContentAlignment)(value));
-			value= resources.c("ImageIndex");
+			value= resources.GetObject("ImageIndex");
 			if (value != null)
 				ctrl.ImageIndex= ((int)(value));
-			value= resources.c("TextAlign");
+			value= resources.GetObject("TextAlign");
 			if (value != null)
 				ctrl.TextAlign= ((System.Drawing.ContentAlignment)(value));
 			return ctrl;
@@ -287,24 +287,24 @@ namespace ChartFX.WinForms.Internal.UI
 			#region OptionsDialog.Button Definition
 
 			Button ctrl= new Button();
-			resources.b(name);
+			resources.SetComponentName(name);
 			ApplyControlProperties(resources,(Control)ctrl);
-			object value= resources.c("BackgroundImage");
+			object value= resources.GetObject("BackgroundImage");
 			if (value != null)
 				ctrl.BackgroundImage= ((System.Drawing.Image)(value));
-			value= resources.c("FlatStyle");
+			value= resources.GetObject("FlatStyle");
 			if (value != null)
 				ctrl.FlatStyle= ((System.Windows.Forms.FlatStyle)(value));
-			value= resources.c("Image");
+			value= resources.GetObject("Image");
 			if (value != null)
 				ctrl.Image= ((System.Drawing.Image)(value));
-			value= resources.c("ImageAlign");
+			value= resources.GetObject("ImageAlign");
 			if (value != null)
 				ctrl.ImageAlign= ((System.Drawing.ContentAlignment)(value));
-			value= resources.c("ImageIndex");
+			value= resources.GetObject("ImageIndex");
 			if (value != null)
 				ctrl.ImageIndex= ((int)(value));
-			value= resources.c("TextAlign");
+			value= resources.GetObject("TextAlign");
 			if (value != null)
 				ctrl.TextAlign= ((System.Drawing.ContentAlignment)(value));
 			return ctrl;
@@ -314,27 +314,27 @@ namespace ChartFX.WinForms.Internal.UI
 		{
 			#region OptionsDialog.TabControl Definition
 			TabControl ctrl= new TabControl();
-			resources.b(name);
+			resources.SetComponentName(name);
 			ApplyControlProperties(resources,(Control)ctrl);
-			object value= resources.c("Alignment");
+			object value= resources.GetObject("Alignment");
 			if (value != null)
 				ctrl.Alignment= ((System.Windows.Forms.TabAlignment)(value));
-			value= resources.c("Appearance");
+			value= resources.GetObject("Appearance");
 			if (value != null)
 				ctrl.Appearance= ((System.Windows.Forms.TabAppearance)(value));
-			value= resources.c("BackgroundImage");
+			value= resources.GetObject("BackgroundImage");
 			if (value != null)
 				ctrl.BackgroundImage= ((System.Drawing.Image)(value));
-			value= resources.c("ItemSize");
+			value= resources.GetObject("ItemSize");
 			if (value != null)
 				ctrl.ItemSize= ((System.Drawing.Size)(value));
-			value= resources.c("Padding");
+			value= resources.GetObject("Padding");
 			if (value != null)
 				ctrl.Padding= ((System.Drawing.Point)(value));
-			value= resources.c("SelectedIndex");
+			value= resources.GetObject("SelectedIndex");
 			if (value != null)
 				ctrl.SelectedIndex= ((int)(value));
-			value= resources.c("ShowToolTips");
+			value= resources.GetObject("ShowToolTips");
 			if (value != null)
 				ctrl.ShowToolTips= ((bool)(value));
 			return ctrl;
@@ -343,23 +343,23 @@ namespace ChartFX.WinForms.Internal.UI
 		static void ApplyComboBoxProperties(ComboBox comboBox,ResourceContext resources,string name)
 		{
 			#region OptionsDialog.ComboBox Definition
-			resources.b(name);
+			resources.SetComponentName(name);
 			ApplyControlProperties(resources,(Control)comboBox);
-			object value= resources.c("BackgroundImage");
+			object value= resources.GetObject("BackgroundImage");
 			if (value != null)
 				comboBox.BackgroundImage= ((System.Drawing.Image)(value));
-			value= resources.c("IntegralHeight");
+			value= resources.GetObject("IntegralHeight");
 			if (value != null)
 				comboBox.IntegralHeight= ((bool)(value));
-			value= resources.c("MaxLength");
+			value= resources.GetObject("MaxLength");
 			if (value != null)
 				comboBox.MaxLength= ((int)(value));
-			value= resources.c("ItemHeight");
+			value= resources.GetObject("ItemHeight");
 			// ItemHeight goes through LogicalToScreen here, rather than only through the Scale
 			// call in ApplyControlProperties.
 			if (value != null)
 				comboBox.ItemHeight= ScaleInfoBase.LogicalToScreen((int)(value));
-			value= resources.c("MaxDropDownItems");
+			value= resources.GetObject("MaxDropDownItems");
 			if (value != null)
 				comboBox.MaxDropDownItems= ((int)(value));
 			// DropDownList is forced after the resources are applied, so the user can only pick
@@ -385,7 +385,7 @@ namespace ChartFX.WinForms.Internal.UI
 		internal static CommandDropDown CreateCommandControl(ResourceContext resources,string name,CommandCollection commands,int firstCommand,int lastCommand)
 		{
 			CommandDropDown ctrl= new CommandDropDown(commands,firstCommand,lastCommand);
-			resources.b(name);
+			resources.SetComponentName(name);
 			ApplyControlProperties(resources,(Control)ctrl);
 			return ctrl;
 		}
@@ -415,30 +415,30 @@ namespace ChartFX.WinForms.Internal.UI
 			#region OptionsDialog.CheckBox Definition
 
 			CheckBox ctrl= new CheckBox();
-			resources.b(name);
+			resources.SetComponentName(name);
 			ApplyControlProperties(resources,(Control)ctrl);
-			object value= resources.c("Appearance");
+			object value= resources.GetObject("Appearance");
 			if (value != null)
 				ctrl.Appearance= ((System.Windows.Forms.Appearance)(value));
-			value= resources.c("BackgroundImage");
+			value= resources.GetObject("BackgroundImage");
 			if (value != null)
 				ctrl.BackgroundImage= ((System.Drawing.Image)(value));
-			value= resources.c("CheckAlign");
+			value= resources.GetObject("CheckAlign");
 			if (value != null)
 				ctrl.CheckAlign= ((System.Drawing.ContentAlignment)(value));
-			value= resources.c("FlatStyle");
+			value= resources.GetObject("FlatStyle");
 			if (value != null)
 				ctrl.FlatStyle= ((System.Windows.Forms.FlatStyle)(value));
-			value= resources.c("Image");
+			value= resources.GetObject("Image");
 			if (value != null)
 				ctrl.Image= ((System.Drawing.Image)(value));
-			value= resources.c("ImageAlign");
+			value= resources.GetObject("ImageAlign");
 			if (value != null)
 				ctrl.ImageAlign= ((System.Drawing.ContentAlignment)(value));
-			value= resources.c("ImageIndex");
+			value= resources.GetObject("ImageIndex");
 			if (value != null)
 				ctrl.ImageIndex= ((int)(value));
-			value= resources.c("TextAlign");
+			value= resources.GetObject("TextAlign");
 			if (value != null)
 				ctrl.TextAlign= ((System.Drawing.ContentAlignment)(value));
 			return ctrl;
@@ -449,30 +449,30 @@ namespace ChartFX.WinForms.Internal.UI
 			#region OptionsDialog.RadioButton Definition
 
 			RadioButton ctrl= new RadioButton();
-			resources.b(name);
+			resources.SetComponentName(name);
 			ApplyControlProperties(resources,(Control)ctrl);
-			object value= resources.c("Appearance");
+			object value= resources.GetObject("Appearance");
 			if (value != null)
 				ctrl.Appearance= ((System.Windows.Forms.Appearance)(value));
-			value= resources.c("BackgroundImage");
+			value= resources.GetObject("BackgroundImage");
 			if (value != null)
 				ctrl.BackgroundImage= ((System.Drawing.Image)(value));
-			value= resources.c("CheckAlign");
+			value= resources.GetObject("CheckAlign");
 			if (value != null)
 				ctrl.CheckAlign= ((System.Drawing.ContentAlignment)(value));
-			value= resources.c("FlatStyle");
+			value= resources.GetObject("FlatStyle");
 			if (value != null)
 				ctrl.FlatStyle= ((System.Windows.Forms.FlatStyle)(value));
-			value= resources.c("Image");
+			value= resources.GetObject("Image");
 			if (value != null)
 				ctrl.Image= ((System.Drawing.Image)(value));
-			value= resources.c("ImageAlign");
+			value= resources.GetObject("ImageAlign");
 			if (value != null)
 				ctrl.ImageAlign= ((System.Drawing.ContentAlignment)(value));
-			value= resources.c("ImageIndex");
+			value= resources.GetObject("ImageIndex");
 			if (value != null)
 				ctrl.ImageIndex= ((int)(value));
-			value= resources.c("TextAlign");
+			value= resources.GetObject("TextAlign");
 			if (value != null)
 				ctrl.TextAlign= ((System.Drawing.ContentAlignment)(value));
 			return ctrl;
@@ -482,32 +482,32 @@ namespace ChartFX.WinForms.Internal.UI
 		{
 			#region OptionsDialog.TextBox Definition
 			TextBox ctrl= new TextBox();
-			resources.b(name);
+			resources.SetComponentName(name);
 			// As with labels, AutoSize comes before ApplyControlProperties so the resource Size is
 			// applied afterward.
-			object value= resources.c("AutoSize");
+			object value= resources.GetObject("AutoSize");
 			if (value != null)
 				ctrl.AutoSize= ((bool)(value));
 			ApplyControlProperties(resources,(Control)ctrl);
-			value= resources.c("BackgroundImage");
+			value= resources.GetObject("BackgroundImage");
 			if (value != null)
 				ctrl.BackgroundImage= ((System.Drawing.Image)(value));
-			value= resources.c("TextAlign");
+			value= resources.GetObject("TextAlign");
 			if (value != null)
 				ctrl.TextAlign= ((System.Windows.Forms.HorizontalAlignment)(value));
-			value= resources.c("MaxLength");
+			value= resources.GetObject("MaxLength");
 			if (value != null)
 				ctrl.MaxLength= ((int)(value));
-			value= resources.c("Multiline");
+			value= resources.GetObject("Multiline");
 			if (value != null)
 				ctrl.Multiline= ((bool)(value));
-			value= resources.c("PasswordChar");
+			value= resources.GetObject("PasswordChar");
 			if (value != null)
 				ctrl.PasswordChar= ((char)(value));
-			value= resources.c("ScrollBars");
+			value= resources.GetObject("ScrollBars");
 			if (value != null)
 				ctrl.ScrollBars= ((System.Windows.Forms.ScrollBars)(value));
-			value= resources.c("WordWrap");
+			value= resources.GetObject("WordWrap");
 			if (value != null)
 				ctrl.WordWrap= ((bool)(value));
 			return ctrl;
@@ -518,18 +518,18 @@ namespace ChartFX.WinForms.Internal.UI
 			#region OptionsDialog.Panel Definition
 
 			Panel ctrl= new Panel();
-			resources.b(name);
+			resources.SetComponentName(name);
 			ApplyControlProperties(resources,(Control)ctrl);
-			object value= resources.c("AutoScroll");
+			object value= resources.GetObject("AutoScroll");
 			if (value != null)
 				ctrl.AutoScroll= ((bool)(value));
-			value= resources.c("AutoScrollMargin");
+			value= resources.GetObject("AutoScrollMargin");
 			if (value != null)
 				ctrl.AutoScrollMargin= ((System.Drawing.Size)(value));
-			value= resources.c("AutoScrollMinSize");
+			value= resources.GetObject("AutoScrollMinSize");
 			if (value != null)
 				ctrl.AutoScrollMinSize= ((System.Drawing.Size)(value));
-			value= resources.c("BackgroundImage");
+			value= resources.GetObject("BackgroundImage");
 			if (value != null)
 				ctrl.BackgroundImage= ((System.Drawing.Image)(value));
 			return ctrl;
@@ -540,15 +540,15 @@ namespace ChartFX.WinForms.Internal.UI
 			#region OptionsDialog.NumericUpDown Definition
 
 			NumericUpDown ctrl= new NumericUpDown();
-			resources.b(name);
+			resources.SetComponentName(name);
 			ApplyControlProperties(resources,(Control)ctrl);
-			object value= resources.c("TextAlign");
+			object value= resources.GetObject("TextAlign");
 			if (value != null)
 				ctrl.TextAlign= ((System.Windows.Forms.HorizontalAlignment)(value));
-			value= resources.c("ThousandsSeparator");
+			value= resources.GetObject("ThousandsSeparator");
 			if (value != null)
 				ctrl.ThousandsSeparator= ((bool)(value));
-			value= resources.c("UpDownAlign");
+			value= resources.GetObject("UpDownAlign");
 			if (value != null)
 				ctrl.UpDownAlign= ((System.Windows.Forms.LeftRightAlignment)(value));
 			return ctrl;
@@ -558,15 +558,15 @@ namespace ChartFX.WinForms.Internal.UI
 		{
 			#region OptionsDialog.PictureBox Definition
 			PictureBox ctrl= new PictureBox();
-			resources.b(name);
+			resources.SetComponentName(name);
 			ApplyControlProperties(resources,(Control)ctrl);
-			object value= resources.c("BackgroundImage");
+			object value= resources.GetObject("BackgroundImage");
 			if (value != null)
 				ctrl.BackgroundImage= ((System.Drawing.Image)(value));
-			value= resources.c("Image");
+			value= resources.GetObject("Image");
 			if (value != null)
 				ctrl.Image= ((System.Drawing.Image)(value));
-			value= resources.c("SizeMode");
+			value= resources.GetObject("SizeMode");
 			if (value != null)
 				ctrl.SizeMode= ((System.Windows.Forms.PictureBoxSizeMode)(value));
 			ctrl.TabStop= false;

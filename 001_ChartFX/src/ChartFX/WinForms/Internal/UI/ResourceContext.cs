@@ -38,24 +38,24 @@ namespace ChartFX.WinForms.Internal.UI
 		}
 
 		/// <summary>The component whose entries are being read.</summary>
-		internal string d
+		internal string ComponentName
 		{
 			get { return name; }
 		}
 
-		internal void b(string name)
+		internal void SetComponentName(string name)
 		{
 			this.name = name;
 		}
 
-		internal object c(string property)
+		internal object GetObject(string property)
 		{
 			if (resourceSet == null)
 				return null;
 			return resourceSet.GetObject(name + "." + property);
 		}
 
-		internal string gs(string property)
+		internal string GetString(string property)
 		{
 			if (resourceSet == null)
 				return null;
