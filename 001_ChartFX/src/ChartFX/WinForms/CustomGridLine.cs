@@ -120,7 +120,7 @@ namespace ChartFX.WinForms
 				alignment=(StringAlignment)info.Serialize("Alignment", alignment, StringAlignment.Near);
 				lineAlignment=(StringAlignment)info.Serialize("LineAlignment", lineAlignment, StringAlignment.Near);
 				// May replace the link, or set it to null, depending on what was loaded.
-				link=Link.a(info, link);
+				link=Link.SerializeLink(info, link);
 
 				highlight = (ConditionalHighlightAttributes)info.Serialize( "Highlight", highlight, "ConditionalHighlightAttributes", ObjFlags.None);
 			}

@@ -155,7 +155,7 @@ namespace ChartFX.WinForms
 				this.attributes.markerShape = (MarkerShape)persist.Serialize( "MarkerShape", this.attributes.markerShape, MarkerShape.Marble);
 				this.attributes.barShape = (BarShape)persist.Serialize( "BarShape", this.attributes.barShape, BarShape.Rectangle);
 				persist.Serialize( "Picture", ref this.attributes.image);
-				this.attributes.link = Link.a( persist, this.attributes.link);
+				this.attributes.link = Link.SerializeLink( persist, this.attributes.link);
 				this.attributes.stacked = (Stacked)persist.Serialize( "Stacked", this.attributes.stacked, Stacked.No);
 				persist.Serialize( "MarkerStep", ref this.attributes.markerStep, (short)1);
 				Gallery gallery = (Gallery)persist.Serialize( "Gallery", this.attributes.gallery, Gallery.Lines);

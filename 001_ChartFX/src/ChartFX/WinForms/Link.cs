@@ -53,7 +53,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Reads or writes the link of an element; returns the link the element keeps.</summary>
-		internal static Link a(IPersistBase persist, Link link)
+		internal static Link SerializeLink(IPersistBase persist, Link link)
 		{
 			return (Link)persist.Serialize("Link", link, "Link", ObjFlags.None);
 		}

@@ -91,7 +91,7 @@ namespace ChartFX.WinForms
 				m_saAlignment = (StringAlignment) persist.Serialize("Alignment", (System.Enum) m_saAlignment, (System.Enum) m_saAlignmentDefault);
 				m_saLineAlignment = (StringAlignment) persist.Serialize("LineAlignment", (System.Enum) m_saLineAlignment, (System.Enum) m_saLineAlignmentDefault);
 				// Link.a returns the link to keep, so m_Link may be replaced during loading.
-				m_Link = Link.a(persist, m_Link);
+				m_Link = Link.SerializeLink(persist, m_Link);
 				// With the Flags persist flag the flags are read as two separate named values.
 				// Otherwise the whole enum is read as one value whose default is PlotAreaOnly.
 				if ((persist.Flags & PersFlags.Flags) != 0)
