@@ -49,7 +49,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Puts the cell's own attributes over the defaults given; false when the cell has none.</summary>
-		internal bool a(CellAttributes attributes, int row, int column)
+		internal bool ApplyTo(CellAttributes attributes, int row, int column)
 		{
 			CellAttributes cell = Find(row, column);
 			if (cell == null)

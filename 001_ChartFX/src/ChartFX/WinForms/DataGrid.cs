@@ -1997,7 +1997,7 @@ namespace ChartFX.WinForms
       if (cellAttributes == null)
         return false;
 
-      if (!cellAttributes.a(attributes, row, column))
+      if (!cellAttributes.ApplyTo(attributes, row, column))
         return false;
 
       Pen pen = null;
