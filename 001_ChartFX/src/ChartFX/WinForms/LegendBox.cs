@@ -495,7 +495,7 @@ namespace ChartFX.WinForms
             bool inverted = false;
             if (this.itemAttributes != null)
             {
-                LegendItemAttributes collectionAttributes = this.itemAttributes.a((ILegendBoxItemCollection) items);
+                LegendItemAttributes collectionAttributes = this.itemAttributes.FindExisting((ILegendBoxItemCollection) items);
                 if (collectionAttributes != null)
                 {
                     ApplyItemAttributes(collectionAttributes, ref collectionColor, ref font);
@@ -545,7 +545,7 @@ namespace ChartFX.WinForms
                 Color color = collectionColor;
                 if (this.itemAttributes != null)
                 {
-                    LegendItemAttributes itemAttr = this.itemAttributes.a((ILegendBoxItemCollection) items, index);
+                    LegendItemAttributes itemAttr = this.itemAttributes.FindExisting((ILegendBoxItemCollection) items, index);
                     if (itemAttr != null)
                     {
                         if (!itemAttr.Visible)
@@ -923,7 +923,7 @@ namespace ChartFX.WinForms
                 bool visible = true;
                 if (this.itemAttributes != null)
                 {
-                    LegendItemAttributes attributes = this.itemAttributes.a((ILegendBoxItemCollection) legendItem);
+                    LegendItemAttributes attributes = this.itemAttributes.FindExisting((ILegendBoxItemCollection) legendItem);
                     if ((attributes != null) && !attributes.Visible)
                     {
                         visible = false;
@@ -938,7 +938,7 @@ namespace ChartFX.WinForms
             // counting and hit-test order.
             if (this.itemAttributes != null)
             {
-                list.Sort(this.itemAttributes.b());
+                list.Sort(this.itemAttributes.CreateCollectionOrder());
             }
             return list;
         }
@@ -963,7 +963,7 @@ namespace ChartFX.WinForms
                 {
                     continue;
                 }
-                LegendItemAttributes attributes = this.itemAttributes.a((ILegendBoxItemCollection) items, index);
+                LegendItemAttributes attributes = this.itemAttributes.FindExisting((ILegendBoxItemCollection) items, index);
                 if ((attributes != null) && !attributes.Visible)
                 {
                     num--;
@@ -1040,7 +1040,7 @@ namespace ChartFX.WinForms
             bool inverted = false;
             if (this.itemAttributes != null)
             {
-                LegendItemAttributes collectionAttributes = this.itemAttributes.a((ILegendBoxItemCollection) items);
+                LegendItemAttributes collectionAttributes = this.itemAttributes.FindExisting((ILegendBoxItemCollection) items);
                 if (collectionAttributes != null)
                 {
                     inverted = collectionAttributes.Inverted;
@@ -1065,7 +1065,7 @@ namespace ChartFX.WinForms
                 }
                 if (this.itemAttributes != null)
                 {
-                    LegendItemAttributes attributes = this.itemAttributes.a((ILegendBoxItemCollection) items, currentIndex);
+                    LegendItemAttributes attributes = this.itemAttributes.FindExisting((ILegendBoxItemCollection) items, currentIndex);
                     if ((attributes != null) && !attributes.Visible)
                     {
                         continue;

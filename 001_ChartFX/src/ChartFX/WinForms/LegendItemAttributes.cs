@@ -92,7 +92,7 @@ namespace ChartFX.WinForms
 		{
 			get
 			{
-				LegendItemAttributes attributes = a(collection);
+				LegendItemAttributes attributes = FindExisting(collection);
 				if (attributes == null)
 					collections[collection] = attributes = new LegendItemAttributes(ambient);
 				return attributes;
@@ -104,7 +104,7 @@ namespace ChartFX.WinForms
 		{
 			get
 			{
-				LegendItemAttributes attributes = a(collection, index);
+				LegendItemAttributes attributes = FindExisting(collection, index);
 				if (attributes == null)
 				{
 					Dictionary<int, LegendItemAttributes> list;
@@ -116,7 +116,7 @@ namespace ChartFX.WinForms
 			}
 		}
 
-		internal LegendItemAttributes a(ILegendItemCollection collection)
+		internal LegendItemAttributes FindExisting(ILegendItemCollection collection)
 		{
 			LegendItemAttributes attributes;
 			if (collection == null)
@@ -125,7 +125,7 @@ namespace ChartFX.WinForms
 			return attributes;
 		}
 
-		internal LegendItemAttributes a(ILegendItemCollection collection, int index)
+		internal LegendItemAttributes FindExisting(ILegendItemCollection collection, int index)
 		{
 			Dictionary<int, LegendItemAttributes> list;
 			LegendItemAttributes attributes = null;
@@ -135,7 +135,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Orders the legend's collections as the chart lists them.</summary>
-		internal IComparer b()
+		internal IComparer CreateCollectionOrder()
 		{
 			return new CollectionOrder(ambient != null ? ambient.LegendBoxItems : null);
 		}
