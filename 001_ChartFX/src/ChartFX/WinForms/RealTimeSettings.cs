@@ -7,7 +7,7 @@ namespace ChartFX.WinForms
 {
 	public class RealTimeSettings : IPersistable
 	{	private IDataEx da;
-		private IDataAmbient ab;
+		private IDataAmbient ambient;
 		private Line loopMarker;
 		private int bufferSize;
         private RealTimeMode realtimeMode;
@@ -30,7 +30,7 @@ namespace ChartFX.WinForms
 		internal void Attach(DataValues data)
 		{
 			this.da = data;
-			this.ab = data.Ambient;
+			this.ambient = data.Ambient;
 		}
 		#endregion
 
@@ -128,8 +128,8 @@ namespace ChartFX.WinForms
 
 		private void Invalidate(RepaintFlags f)
 		{
-			if (ab != null)
-				ab.Repaint(f);
+			if (ambient != null)
+				ambient.Repaint(f);
 		}
 		#region BufferSize
 		public int BufferSize
@@ -173,7 +173,7 @@ namespace ChartFX.WinForms
 			get
 			{
 				if (this.loopMarker == null)
-					this.loopMarker = new Line(this.ab, ElementColor.Red);
+					this.loopMarker = new Line(this.ambient, ElementColor.Red);
 
 				return this.loopMarker;
 			}
@@ -252,7 +252,7 @@ namespace ChartFX.WinForms
 			}
 
 			bool fullRepaint = true;
-			Axis axis = this.ab.GlobalAttributes.axisX;
+			Axis axis = this.ambient.GlobalAttributes.axisX;
 
 			// Only a scrollable axis or a full buffer allows a partial repaint. Otherwise the
 			// whole view is invalidated.
@@ -265,9 +265,9 @@ namespace ChartFX.WinForms
 					// The marker size is widened by the loop marker's width, or by 1 when no
 					// marker exists, so the invalidated area covers it.
 					int markerSize = 0;
-					if ((this.ab.GlobalAttributes.typeProp & GalleryProp.Marker) != 0)
+					if ((this.ambient.GlobalAttributes.typeProp & GalleryProp.Marker) != 0)
 					{
-						markerSize = this.ab.GlobalAttributes.markerSize;
+						markerSize = this.ambient.GlobalAttributes.markerSize;
 						if (this.loopMarker == null)
 							markerSize++;
 						else
@@ -279,7 +279,7 @@ namespace ChartFX.WinForms
 					int point = append ? oldHead : this.head;
 					for (int i = 0; i < this.addedPoints; i++)
 					{
-						this.ab.InvalidatePoint(point, this.ab.GlobalAttributes.typeProp, true, scrollLabels, markerSize);
+						this.ambient.InvalidatePoint(point, this.ambient.GlobalAttributes.typeProp, true, scrollLabels, markerSize);
 						point++;
 					}
 				}
@@ -288,7 +288,7 @@ namespace ChartFX.WinForms
 					// A full buffer in scroll mode shifts the plot by the added count instead of
 					// repainting. Labels follow the data offset only when scrollLabels is set.
 					this.dataOffset += this.addedPoints;
-					this.ab.ScrollPlotArea(append ? this.addedPoints : -this.addedPoints, scrollLabels, false);
+					this.ambient.ScrollPlotArea(append ? this.addedPoints : -this.addedPoints, scrollLabels, false);
 
 					if (scrollLabels)
 						this.labelOffset = this.dataOffset;
