@@ -13,7 +13,7 @@ namespace ChartFX.WinForms.Adornments
 		ImageMode mode;
 		Image image;
 		Rectangle rectBounds;
-		IAdornmentHost ih;
+		IAdornmentHost host;
 		Color clrBack;
 		PixelFormat pixelFormat;
 
@@ -276,11 +276,11 @@ namespace ChartFX.WinForms.Adornments
 		{
 			get
 			{
-				return ih;
+				return host;
 			}
 			set
 			{
-				ih = value;
+				host = value;
 			}
 		}
 
@@ -326,8 +326,8 @@ namespace ChartFX.WinForms.Adornments
 				mode = value;
 
 				// Each property change asks the host, if any, to repaint.
-				if (ih != null)
-					ih.OnAdornmentDirty(false, false);
+				if (host != null)
+					host.OnAdornmentDirty(false, false);
 			}
 		}
 
@@ -344,8 +344,8 @@ namespace ChartFX.WinForms.Adornments
 			{
 				image = value;
 				this.pixelFormat = image == null ? PixelFormat.Undefined : image.PixelFormat;
-				if (ih != null)
-					ih.OnAdornmentDirty(false, false);
+				if (host != null)
+					host.OnAdornmentDirty(false, false);
 			}
 		}
 
@@ -361,8 +361,8 @@ namespace ChartFX.WinForms.Adornments
 			{
 				clrBack = value;
 
-				if (ih != null)
-					ih.OnAdornmentDirty(false, false);
+				if (host != null)
+					host.OnAdornmentDirty(false, false);
 			}
 		}
 
