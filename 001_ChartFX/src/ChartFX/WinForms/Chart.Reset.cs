@@ -23,9 +23,9 @@ namespace ChartFX.WinForms
         #region Constructor/Destructor
         private void ApplyChangeFlags(ChartDefaults flags)
         {
-            // The m flag in internalFlags selects teardown: when set, parts are disposed and left
+            // The Disposing flag in internalFlags selects teardown: when set, parts are disposed and left
             // null; when clear, several of them are rebuilt with defaults instead.
-            bool disposing = (internalFlags & ChartFlags.m) != 0;
+            bool disposing = (internalFlags & ChartFlags.Disposing) != 0;
 
             // Layout is suspended for the whole reset so that each step does not trigger its own
             // relayout; the matching decrement at the end must run for every path through this
@@ -407,10 +407,10 @@ namespace ChartFX.WinForms
 
         internal bool IgnoreBackground
         {
-            get { return (internalFlags & ChartFlags.k) != 0; }
+            get { return (internalFlags & ChartFlags.IgnoreBackground) != 0; }
             set
             {
-                if (value) internalFlags |= ChartFlags.k; else internalFlags &= ~ChartFlags.k;
+                if (value) internalFlags |= ChartFlags.IgnoreBackground; else internalFlags &= ~ChartFlags.IgnoreBackground;
             }
         }
 

@@ -211,17 +211,17 @@ namespace ChartFX.WinForms
 
 		private void DisposeResources ()
 		{
-			// These flags are set before anything is released. AddDockableBar checks ChartFlags.l
+			// These flags are set before anything is released. AddDockableBar checks ChartFlags.SkipPostAdd
 			// and skips PostAdd, so bars added during teardown are not post-processed.
-			internalFlags |= ChartFlags.l | ChartFlags.m;
+			internalFlags |= ChartFlags.SkipPostAdd | ChartFlags.Disposing;
 			if (localResources != null)
 			{
 				localResources.Dispose ();
 				localResources = null;
 			}
-			// The second argument is true only while ChartFlags.i is clear, and SetChartFont keeps
+			// The second argument is true only while ChartFlags.FontSupplied is clear, and SetChartFont keeps
 			// that flag in step with whether a font was supplied.
-			ChartUtilities.a (ref chartFont, (internalFlags & ChartFlags.i) == 0);
+			ChartUtilities.a (ref chartFont, (internalFlags & ChartFlags.FontSupplied) == 0);
 			if (globalAttributes != null)
 			{
 				((IDisposable)globalAttributes).Dispose ();
@@ -316,19 +316,19 @@ namespace ChartFX.WinForms
 			// same instance again skips that step.
 			if (chartFont != font)
 			{
-				ChartUtilities.a (ref chartFont, (internalFlags & ChartFlags.i) == 0);
+				ChartUtilities.a (ref chartFont, (internalFlags & ChartFlags.FontSupplied) == 0);
 			}
-			// ChartFlags.i records whether a font was supplied; null clears both the font and the
+			// ChartFlags.FontSupplied records whether a font was supplied; null clears both the font and the
 			// flag.
 			if (font == null)
 			{
 				chartFont = null;
-				internalFlags &= ~ChartFlags.i;
+				internalFlags &= ~ChartFlags.FontSupplied;
 			}
 			else
 			{
 				chartFont = font;
-				internalFlags |= ChartFlags.i;
+				internalFlags |= ChartFlags.FontSupplied;
 			}
 			RepaintParts ((RepaintFlags)1052719);
 		}
@@ -428,7 +428,7 @@ namespace ChartFX.WinForms
 			{
 				bar.BarEvent (BarEvent.SetDoubleBuffer, false);
 			}
-			if ((internalFlags & ChartFlags.l) == 0)
+			if ((internalFlags & ChartFlags.SkipPostAdd) == 0)
 			{
 				frame.PostAdd (bar);
 			}

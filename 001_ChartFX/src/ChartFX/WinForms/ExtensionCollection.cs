@@ -298,20 +298,20 @@ using System.Globalization;
     }
     private void UpdateSeriesFlag(IExtensionX extension)      {
       if (SkipsSeriesSerialization (extension))
-        chart.InternalFlag |= ChartFlags.q;
+        chart.InternalFlag |= ChartFlags.NoDesignTimeSerializeSeries;
     }
     private void RefreshSeriesFlag() {
       if (chart != null) {
         // The flag is cleared first and set again only if any remaining extension still asks to
         // skip series serialization.
-        chart.InternalFlag &= ~ChartFlags.q;
+        chart.InternalFlag &= ~ChartFlags.NoDesignTimeSerializeSeries;
 
         System.Collections.IEnumerator me = MainList.GetEnumerator();
         while (me.MoveNext()) {
           object o = me.Current;
           IExtensionX ext = o as IExtensionX;
           if (ext != null && SkipsSeriesSerialization (ext)) {
-            chart.InternalFlag |= ChartFlags.q;
+            chart.InternalFlag |= ChartFlags.NoDesignTimeSerializeSeries;
             break;
           }
         }
