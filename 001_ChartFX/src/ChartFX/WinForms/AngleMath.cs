@@ -12,14 +12,14 @@ namespace ChartFX.WinForms
 		private const double Epsilon = 1e-9;
 
 		/// <summary>Ceiling, tolerant of rounding noise.</summary>
-		public static double c(double value)
+		public static double TolerantCeiling(double value)
 		{
 			double r = Math.Round(value);
 			return Math.Abs(value - r) < Epsilon ? r : Math.Ceiling(value);
 		}
 
 		/// <summary>Floor, tolerant of rounding noise.</summary>
-		public static double d(double value)
+		public static double TolerantFloor(double value)
 		{
 			double r = Math.Round(value);
 			return Math.Abs(value - r) < Epsilon ? r : Math.Floor(value);
@@ -27,25 +27,25 @@ namespace ChartFX.WinForms
 
 		public static double Floor(double value)
 		{
-			return d(value);
+			return TolerantFloor(value);
 		}
 
 		/// <summary>A step in whole units: the ceiling, never below one unit.</summary>
 		public static double RoundStep(double value)
 		{
-			return Math.Max(1.0, c(value));
+			return Math.Max(1.0, TolerantCeiling(value));
 		}
 
 		/// <summary>Rounds a positive scale down to a whole number, never below one.</summary>
 		public static double HumbleNumberMinimal(double value)
 		{
-			return Math.Max(1.0, d(value));
+			return Math.Max(1.0, TolerantFloor(value));
 		}
 
 		/// <summary>Rounds a negative scale up to a whole number, never above minus one.</summary>
 		public static double HumbleNumberMaximal(double value)
 		{
-			return Math.Min(-1.0, c(value));
+			return Math.Min(-1.0, TolerantCeiling(value));
 		}
 
 		public static double ToRad(double degrees)
@@ -64,13 +64,13 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Degrees to radians (the label angle in tenths is divided by ten by the caller).</summary>
-		public static double b(double degrees)
+		public static double DegToRad(double degrees)
 		{
 			return ToRad(degrees);
 		}
 
 		/// <summary>An angle of whole degrees brought into 0..359.</summary>
-		public static int b(int degrees)
+		public static int NormalizeDegrees(int degrees)
 		{
 			degrees %= 360;
 			return degrees < 0 ? degrees + 360 : degrees;
@@ -87,7 +87,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Radians to degrees.</summary>
-		public static double a(double radians)
+		public static double RadToDeg(double radians)
 		{
 			return ToDegrees(radians);
 		}
@@ -100,7 +100,7 @@ namespace ChartFX.WinForms
 				angle += 360.0;
 		}
 
-		public static void a(ref double angle)
+		public static void NormalizeDegrees(ref double angle)
 		{
 			Normalize(ref angle);
 		}
@@ -139,7 +139,7 @@ namespace ChartFX.WinForms
 
 		/// <summary>The start angle of an arc on an ellipse of half sizes halfWidth by halfHeight; horizontal
 		/// ellipses measure the angle from the other axis.</summary>
-		public static double a(double angle, double halfWidth, double halfHeight, bool horizontal)
+		public static double EllipseAngle(double angle, double halfWidth, double halfHeight, bool horizontal)
 		{
 			return horizontal ? EllipseAngle(angle, halfHeight, halfWidth) : EllipseAngle(angle, halfWidth, halfHeight);
 		}
@@ -159,7 +159,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>The distance between two points.</summary>
-		public static double a(Point start, Point end)
+		public static double Distance(Point start, Point end)
 		{
 			double dx = end.X - start.X;
 			double dy = end.Y - start.Y;
@@ -167,7 +167,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>The grid shape (columns by rows) closest to a square that holds count items.</summary>
-		public static void a(int count, out int width, out int height)
+		public static void GetSquareGrid(int count, out int width, out int height)
 		{
 			width = Math.Max(1, (int)Math.Ceiling(Math.Sqrt(count)));
 			height = Math.Max(1, (count + width - 1) / width);

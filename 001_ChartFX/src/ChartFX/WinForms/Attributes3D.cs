@@ -65,7 +65,7 @@ namespace ChartFX.WinForms
 		public int AngleX
 		{
 			get { return angleX; }
-			set { angleX = AngleMath.b(value); Repaint(); }
+			set { angleX = AngleMath.NormalizeDegrees(value); Repaint(); }
 		}
 
 		/// <summary>The turn about the vertical axis, in degrees 0..359.</summary>
@@ -73,7 +73,7 @@ namespace ChartFX.WinForms
 		public int AngleY
 		{
 			get { return angleY; }
-			set { angleY = AngleMath.b(value); Repaint(); }
+			set { angleY = AngleMath.NormalizeDegrees(value); Repaint(); }
 		}
 
 		[DefaultValue(0)]

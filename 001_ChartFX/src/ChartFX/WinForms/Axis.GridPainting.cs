@@ -175,10 +175,10 @@ namespace ChartFX.WinForms {
                     // Real-time scrolling keeps grid lines on data points. dataOffset is how far
                     // the visible start sits past a multiple of the major step. With offset 7,
                     // label offset 0 and step 5, it gives 7 - 5 = 2.
-                    paintInfo.dataOffset = realTimeOffset - paintInfo.labelOffset - AngleMath.d((realTimeOffset - paintInfo.labelOffset) / absStep) * absStep;
+                    paintInfo.dataOffset = realTimeOffset - paintInfo.labelOffset - AngleMath.TolerantFloor((realTimeOffset - paintInfo.labelOffset) / absStep) * absStep;
                     // The first step is then stretched to the next multiple of the step. With
                     // offset 7 and step 5 the remainder is 2, so step grows by 3.
-                    int remainder = (int)(realTimeOffset - AngleMath.d(realTimeOffset / absStep) * absStep);
+                    int remainder = (int)(realTimeOffset - AngleMath.TolerantFloor(realTimeOffset / absStep) * absStep);
                     if (remainder != 0)
                         step += absStep - remainder;
                 }

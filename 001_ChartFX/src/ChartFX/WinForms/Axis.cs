@@ -92,7 +92,7 @@ namespace ChartFX.WinForms
 				if (value != 0d)
 				{
 					double physical = scaleInfo.LogicalToPhysical(pixelsPerUnit);
-					units = Math.Max((int)AngleMath.c((range - margin / physical) / value), 0);
+					units = Math.Max((int)AngleMath.TolerantCeiling((range - margin / physical) / value), 0);
 				}
 			}
 			return units;
@@ -267,13 +267,13 @@ namespace ChartFX.WinForms
 				// two rounding calls trade places.
 				if (dataMinimum < dataMaximum)
 				{
-					minView = dataMinimum + AngleMath.d( (minView - dataMinimum) / alabel) * alabel;
-					maxView = dataMinimum + AngleMath.c( (maxView - dataMinimum) / alabel) * alabel;
+					minView = dataMinimum + AngleMath.TolerantFloor( (minView - dataMinimum) / alabel) * alabel;
+					maxView = dataMinimum + AngleMath.TolerantCeiling( (maxView - dataMinimum) / alabel) * alabel;
 				}
 				else
 				{
-					minView = dataMinimum + AngleMath.c( (minView - dataMinimum) / alabel) * alabel;
-					maxView = dataMinimum + AngleMath.d( (maxView - dataMinimum) / alabel) * alabel;
+					minView = dataMinimum + AngleMath.TolerantCeiling( (minView - dataMinimum) / alabel) * alabel;
+					maxView = dataMinimum + AngleMath.TolerantFloor( (maxView - dataMinimum) / alabel) * alabel;
 				}
 			}
 		}
@@ -423,7 +423,7 @@ namespace ChartFX.WinForms
 						// Converts the hit position into a label index by removing dataMinimum,
 						// dividing by labelMultiplier and adding 0.5 before conversion.
 						double v = (hitPosition - dataMinimum) / labelMultiplier;
-						int dpos = (int)AngleMath.d(v + 0.5);
+						int dpos = (int)AngleMath.TolerantFloor(v + 0.5);
 						return labelCollection[dpos];
 					}
 					if(axisTitle!=null) return axisTitle.Text;
@@ -481,7 +481,7 @@ namespace ChartFX.WinForms
 						nValue -= 0.5;
 						nValues--;
 					}
-					int value = (int)AngleMath.c(nValue) - 1;
+					int value = (int)AngleMath.TolerantCeiling(nValue) - 1;
 					// Values outside the point range give no highlight.
 					if (value < 0 || value >= nValues)
 					{

@@ -454,8 +454,8 @@ namespace ChartFX.WinForms
                     // through AngleMath helpers before zooming, one helper for each end.
                     if (!chartLayout.m_bUseXData && !axis.LabelsFormat.IsDateTime)
                     {
-                        value1 = AngleMath.c(value1);
-                        value2 = AngleMath.d(value2);
+                        value1 = AngleMath.TolerantCeiling(value1);
+                        value2 = AngleMath.TolerantFloor(value2);
                     }
                 }
                 else

@@ -81,7 +81,7 @@ namespace ChartFX.WinForms
 				{
 					// With no size from the handler, the grid shape is derived from the
 					// sub-command count alone.
-					AngleMath.a(count, out width, out height);
+					AngleMath.GetSquareGrid(count, out width, out height);
 				}
 				fHasImage = true;
 			}

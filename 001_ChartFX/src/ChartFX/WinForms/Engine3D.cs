@@ -1176,7 +1176,7 @@ namespace ChartFX.WinForms
             // The start angle is adjusted against half the rear ellipse's width and height before
             // it is used with AddArc. Integer division halves odd sizes down; for example, a width
             // of 7 gives 3.
-            startAngle = (float)AngleMath.a((double)startAngle, (double)(rearBounds.Width / 2), (double)(rearBounds.Height / 2), horizontal);
+            startAngle = (float)AngleMath.EllipseAngle((double)startAngle, (double)(rearBounds.Width / 2), (double)(rearBounds.Height / 2), horizontal);
             float sweepAngle = 180f;
             if (isCone)
             {
@@ -1498,10 +1498,10 @@ namespace ChartFX.WinForms
                 tangentX = (radiusY * radiusY) / distanceY;
                 tangentY *= radiusY / radiusX;
             }
-            // The tangent angle is converted through AngleMath.a and then adjusted to the
+            // The tangent angle is converted through AngleMath.RadToDeg and then adjusted to the
             // ellipse's aspect in the same way as the start angle at the call site.
-            double angle = AngleMath.a(Math.Atan2(tangentX, tangentY));
-            angle = AngleMath.a(angle, radiusX, radiusY, horizontal);
+            double angle = AngleMath.RadToDeg(Math.Atan2(tangentX, tangentY));
+            angle = AngleMath.EllipseAngle(angle, radiusX, radiusY, horizontal);
             // Past 90° of X rotation the view is upside down, so the widening has to go the other
             // way.
             if (this.attributes.AngleX > 90)
@@ -1561,7 +1561,7 @@ namespace ChartFX.WinForms
             }
             // When the gradient endpoints are 2 units apart or less, the gradient is skipped,
             // because the gradient brush needs two distinct points.
-            if (AngleMath.a(start, end) <= 2.0)
+            if (AngleMath.Distance(start, end) <= 2.0)
             {
                 return brush;
             }
@@ -1702,7 +1702,7 @@ namespace ChartFX.WinForms
             int current = (count - 1) / 2;
             if (this.attributes.Rotated)
             {
-                current += (int)Math.Floor((AngleMath.b(this.attributes.AngleY) / step) + 0.5);
+                current += (int)Math.Floor((AngleMath.NormalizeDegrees(this.attributes.AngleY) / step) + 0.5);
                 current %= count;
             }
             bool shaded = this.attributes.Enabled && (this.attributes.Shadow != Shadow.None) && ((flags & Flag3D.NoShadow) == 0);
@@ -2156,10 +2156,10 @@ namespace ChartFX.WinForms
             }
             double start = startAngle;
             double end = startAngle + sweepAngle;
-            // The start and end angles are passed through AngleMath.a before being compared with
+            // The start and end angles are passed through AngleMath.NormalizeDegrees before being compared with
             // 180. The original startAngle and sweepAngle are still used for the arcs.
-            AngleMath.a(ref start);
-            AngleMath.a(ref end);
+            AngleMath.NormalizeDegrees(ref start);
+            AngleMath.NormalizeDegrees(ref end);
             LinearGradientBrush gradientBrush = null;
             Brush wallBrush;
             if (this.attributes.Shadow == Shadow.None)

@@ -57,7 +57,7 @@ namespace ChartFX.WinForms {
 				}
 				else
 				{
-					radians = AngleMath.b(angle/10.0);
+					radians = AngleMath.DegToRad(angle/10.0);
 					dy=(int)(-System.Math.Cos(radians)*(m_attributesThis.markerSize+1));
 					dx=(int)(-System.Math.Sin(radians)*(m_attributesThis.markerSize+1));
 				}

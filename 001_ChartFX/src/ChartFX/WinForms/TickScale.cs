@@ -20,9 +20,9 @@ namespace ChartFX.WinForms
 				}
 				else
 				{
-					min = Math.Pow(logBase, AngleMath.d(this.ScaleAxis.ValueToLog(min)));
+					min = Math.Pow(logBase, AngleMath.TolerantFloor(this.ScaleAxis.ValueToLog(min)));
 				}
-				max = Math.Pow(logBase, AngleMath.c(this.ScaleAxis.ValueToLog(max)));
+				max = Math.Pow(logBase, AngleMath.TolerantCeiling(this.ScaleAxis.ValueToLog(max)));
 				return;
 			}
 			if (forceZero)
@@ -42,7 +42,7 @@ namespace ChartFX.WinForms
 			{
 				return;
 			}
-			int exponent = (int)AngleMath.d(Math.Log10(range));
+			int exponent = (int)AngleMath.TolerantFloor(Math.Log10(range));
 			double newMin = min;
 			double newMax = max;
 			// Rounds outward at ever finer powers of ten until the span is at most 1.1 times the
@@ -51,10 +51,10 @@ namespace ChartFX.WinForms
 			do
 			{
 				double unit = Math.Pow(10.0, (double)exponent);
-				newMax = AngleMath.c(max / unit) * unit;
+				newMax = AngleMath.TolerantCeiling(max / unit) * unit;
 				if (!forceZero)
 				{
-					newMin = AngleMath.d(min / unit) * unit;
+					newMin = AngleMath.TolerantFloor(min / unit) * unit;
 				}
 				exponent--;
 			}
@@ -69,10 +69,10 @@ namespace ChartFX.WinForms
 			int decimals = this.AdjustDecimals(format, this.ScaleAxis.LabelsFormat.Decimals);
 			// The half-decade shift makes ranges near the top of a decade round with the smaller
 			// power.
-			int exponent = (int)AngleMath.d(Math.Log10(range) - 0.5);
+			int exponent = (int)AngleMath.TolerantFloor(Math.Log10(range) - 0.5);
 			double unit = Math.Pow(10.0, (double)exponent);
 			double precision = Math.Pow(10.0, (double)decimals);
-			double newStep = AngleMath.c(step / unit) * unit;
+			double newStep = AngleMath.TolerantCeiling(step / unit) * unit;
 			// If rounding grows the step by more than a tenth of the range, a finer unit is used,
 			// but never finer than the label decimals allow.
 			if (newStep - step > 0.1 * range)
@@ -80,7 +80,7 @@ namespace ChartFX.WinForms
 				unit /= 10.0;
 				if (unit > Math.Pow(10.0, (double)(-decimals)))
 				{
-					newStep = AngleMath.c(step / unit) * unit;
+					newStep = AngleMath.TolerantCeiling(step / unit) * unit;
 				}
 			}
 			if ((this.ScaleAxis.Style & AxisStyles.AutoMinorStep) == (AxisStyles)0)
@@ -96,7 +96,7 @@ namespace ChartFX.WinForms
 				// The leading digit of the step picks a minor step that divides it evenly. For
 				// example, 6, 8 and 10 split by 2, and 9 splits by 3. A leading 1 is treated as 10
 				// of the next lower unit.
-				int digit = (int)AngleMath.d(newStep / unit);
+				int digit = (int)AngleMath.TolerantFloor(newStep / unit);
 				if (digit == 1)
 				{
 					digit = 10;
@@ -125,8 +125,8 @@ namespace ChartFX.WinForms
 				newStep /= 2.0;
 			}
 			// Both steps are rounded up to the number of decimals the labels show.
-			step = AngleMath.c(newStep * precision) / precision;
-			minorStep = AngleMath.c(minorStep * precision) / precision;
+			step = AngleMath.TolerantCeiling(newStep * precision) / precision;
+			minorStep = AngleMath.TolerantCeiling(minorStep * precision) / precision;
 		}
 
 		public virtual double GetTickValue(double value, double offset, double step, ref bool isLabel)
