@@ -166,14 +166,14 @@ namespace ChartFX.WinForms {
       // though cachedScaleData.a may change minValue and dataMax.
       bool inv = minValue > dataMax || (styles & AxisStyles.Inverted) != 0;
       if (inv)
-        ChartUtilities.a(ref minValue, ref dataMax);
+        ChartUtilities.Exchange(ref minValue, ref dataMax);
 
       CacheScaleData(Ambient.ScaleInfo);
 
       cachedScaleData.a(ref minValue, ref dataMax);
 
       if (inv)
-        ChartUtilities.a(ref minValue, ref dataMax);
+        ChartUtilities.Exchange(ref minValue, ref dataMax);
       Repaint(repaintFlags | RepaintFlags.REINIT_PAINTER);
 
     }
@@ -351,7 +351,7 @@ namespace ChartFX.WinForms {
       Rectangle tbounds = bounds;
       foreach (Axis axis in this)
         axis.PaintAxis(scaleInfo, g, ref tbounds, repaint);
-      ChartUtilities.a(out bounds, ref tbounds);
+      ChartUtilities.CopyRectangle(out bounds, ref tbounds);
     }
 
     internal AxisPaint CollectPaint(MarkPainter painter, Rectangle[] bounds, AxisPaint paint) {

@@ -230,7 +230,7 @@ namespace ChartFX.WinForms
 
 					if (isText) {
 						if (!string.IsNullOrEmpty(text))
-							sb.Append(ChartUtilities.a(culture, text, flags));
+							sb.Append(ChartUtilities.ToInfoStringText(culture, text, flags));
 						else
 							skipSeparators = true;
 					} else if (!DataValues.IsHiddenValue(value)) {

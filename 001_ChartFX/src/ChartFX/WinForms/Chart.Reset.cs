@@ -128,11 +128,11 @@ namespace ChartFX.WinForms
             {
                 if (disposing)
                 {
-                    ChartUtilities.a(Background);
+                    ChartUtilities.TryDispose(Background);
                     Background = null;
-                    ChartUtilities.a(Border);
+                    ChartUtilities.TryDispose(Border);
                     Border = null;
-                    ChartUtilities.a(adornment);
+                    ChartUtilities.TryDispose(adornment);
                     adornment = null;
                 }
                 else
@@ -164,7 +164,7 @@ namespace ChartFX.WinForms
             if ((flags & ChartDefaults.q) != 0)
             {
                 if (disposing)
-                    ChartUtilities.a(dataSourceConfig);
+                    ChartUtilities.TryDispose(dataSourceConfig);
                 dataSourceConfig = null;
             }
             if (frame != null)
@@ -429,15 +429,15 @@ namespace ChartFX.WinForms
             // are swapped first.
             if (chartLayout.m_bHorizontal)
             {
-                ChartUtilities.a(ref x1, ref y1);
-                ChartUtilities.a(ref x2, ref y2);
+                ChartUtilities.Exchange(ref x1, ref y1);
+                ChartUtilities.Exchange(ref x2, ref y2);
             }
             // The corners are ordered so that x1/x2 and y1/y2 follow the direction of the axes;
             // the comparison is reversed in horizontal mode.
             if (chartLayout.m_bHorizontal ? x1 < x2 : x1 > x2)
-                ChartUtilities.a(ref x1, ref x2);
+                ChartUtilities.Exchange(ref x1, ref x2);
             if (chartLayout.m_bHorizontal ? y1 < y2 : y1 > y2)
-                ChartUtilities.a(ref y1, ref y2);
+                ChartUtilities.Exchange(ref y1, ref y2);
 
             // All the axis zooms are grouped in one update, so the chart redraws once at EndUpdate
             // rather than once per axis.

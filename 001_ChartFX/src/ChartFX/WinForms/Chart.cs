@@ -153,7 +153,7 @@ namespace ChartFX.WinForms
 
 		internal static object GetResourceValue (string name, bool ignoreCase)
 		{
-			return ChartUtilities.a (resourceSet, name, ignoreCase);
+			return ChartUtilities.GetResourceObject (resourceSet, name, ignoreCase);
 		}
 
 		private static ChartFX.WinForms.Internal.Palette DefaultPalette
@@ -221,7 +221,7 @@ namespace ChartFX.WinForms
 			}
 			// The second argument is true only while ChartFlags.FontSupplied is clear, and SetChartFont keeps
 			// that flag in step with whether a font was supplied.
-			ChartUtilities.a (ref chartFont, (internalFlags & ChartFlags.FontSupplied) == 0);
+			ChartUtilities.ReleaseFont (ref chartFont, (internalFlags & ChartFlags.FontSupplied) == 0);
 			if (globalAttributes != null)
 			{
 				((IDisposable)globalAttributes).Dispose ();
@@ -242,12 +242,12 @@ namespace ChartFX.WinForms
 			}
 			((IDisposable)xAxes).Dispose ();
 			((IDisposable)panes).Dispose ();
-			ChartUtilities.a ((object)toolBar);
-			ChartUtilities.a ((object)bottomToolBar);
-			ChartUtilities.a ((object)legendPanel);
-			ChartUtilities.a ((object)grid);
-			ChartUtilities.a ((object)highlightAttributes);
-			ChartUtilities.a ((object)printer);
+			ChartUtilities.TryDispose ((object)toolBar);
+			ChartUtilities.TryDispose ((object)bottomToolBar);
+			ChartUtilities.TryDispose ((object)legendPanel);
+			ChartUtilities.TryDispose ((object)grid);
+			ChartUtilities.TryDispose ((object)highlightAttributes);
+			ChartUtilities.TryDispose ((object)printer);
 		}
 
 		[EditorBrowsable (EditorBrowsableState.Never)]
@@ -312,11 +312,11 @@ namespace ChartFX.WinForms
 
 		internal void SetChartFont (Font font)
 		{
-			// The previous font goes through ChartUtilities.a before being replaced. Passing the
+			// The previous font goes through ChartUtilities.ReleaseFont before being replaced. Passing the
 			// same instance again skips that step.
 			if (chartFont != font)
 			{
-				ChartUtilities.a (ref chartFont, (internalFlags & ChartFlags.FontSupplied) == 0);
+				ChartUtilities.ReleaseFont (ref chartFont, (internalFlags & ChartFlags.FontSupplied) == 0);
 			}
 			// ChartFlags.FontSupplied records whether a font was supplied; null clears both the font and the
 			// flag.
@@ -504,7 +504,7 @@ namespace ChartFX.WinForms
 			// disposed here.
 			if (gx == null)
 			{
-				gx = ChartUtilities.b ((object)this);
+				gx = ChartUtilities.CreateGraphics ((object)this);
 				disposeGraphics = true;
 			}
 			// Pending-update bits select the steps. The full layout pass runs before the

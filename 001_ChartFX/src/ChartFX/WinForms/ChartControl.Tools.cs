@@ -146,7 +146,7 @@ namespace ChartFX.WinForms
 			if (this.position != 0)
 				flags |= CommandPaintFlags.IndentText;
 			
-			item.Commands.Painter.OnDrawItem(item.Commands, ChartUtilities.a(e, null, commandIndex), flags,
+			item.Commands.Painter.OnDrawItem(item.Commands, ChartUtilities.ToCommandArgs(e, null, commandIndex), flags,
 				itemCommand, commandIndex
 				);
 		}
@@ -174,7 +174,7 @@ namespace ChartFX.WinForms
 			if (this.position != 0)
 				flags |= CommandPaintFlags.IndentText;
 			MeasureItemCmdEventArgs args = 
-				ChartUtilities.a(e, null, iCmd, e.Index);
+				ChartUtilities.ToCommandArgs(e, null, iCmd, e.Index);
 			item.Commands.Painter.OnMeasureItem(item.Commands, args, flags, command, iCmd);
 			e.ItemWidth = args.ItemWidth;
 			e.ItemHeight = args.ItemHeight;
@@ -355,7 +355,7 @@ namespace ChartFX.WinForms
 				if ((e.State & DrawItemState.ComboBoxEdit) != 0)
 					flags |= CommandPaintFlags.ComboEdit;
 				
-				commands.Painter.OnDrawItem(commands, ChartUtilities.a(e, null, cmd),
+				commands.Painter.OnDrawItem(commands, ChartUtilities.ToCommandArgs(e, null, cmd),
 					flags, command, cmd
 					);
 			}
@@ -367,7 +367,7 @@ namespace ChartFX.WinForms
 			{
 				int cmd = (int)this.Items[index];
 				Command command = commands.GetCommandFromIndex(cmd);
-				commands.Painter.OnMeasureItem(commands, ChartUtilities.a(e, null, cmd, e.Index),
+				commands.Painter.OnMeasureItem(commands, ChartUtilities.ToCommandArgs(e, null, cmd, e.Index),
 					CommandPaintFlags.List | 
 						CommandPaintFlags.NoSelector | CommandPaintFlags.NoCheck | CommandPaintFlags.Text, 
 						command, cmd
@@ -395,7 +395,7 @@ namespace ChartFX.WinForms
 		{
             HiliteFlags style;
             Rectangle rc = this.ClientRectangle;
-            Rectangle rc2 = ChartUtilities.a(g, rc, Enabled);
+            Rectangle rc2 = ChartUtilities.DrawComboFrame(g, rc, Enabled);
             if (this.Focused)
                 style = HiliteFlags.On;
             else

@@ -327,7 +327,7 @@ namespace ChartFX.WinForms
 				StopCredits();
 				return true;
 			}
-			if (ChartUtilities.a(e))
+			if (ChartUtilities.IsCreditsClick(e))
 			{
 				StartCredits();
 				return false;
@@ -411,7 +411,7 @@ namespace ChartFX.WinForms
 
 			IUIObject io = this.GetObjectAt(e.X, e.Y);
 			HitTestEventArgs hitArgs = new HitTestEventArgs(e, this, io);
-			int detail = ChartUtilities.b(e);
+			int detail = ChartUtilities.GetClickCount(e);
 			this.core.OnMouseDown(hitArgs);
 			if (hitArgs.Handled)
 				return;
@@ -684,7 +684,7 @@ namespace ChartFX.WinForms
 				return;
 
 			if (this.si.m_bHorizontal)
-				ChartUtilities.a(ref x, ref y);
+				ChartUtilities.Exchange(ref x, ref y);
 
 			text = string.Format(this.core.Culture, "{0}, {1}",
 				this.core.AxisX.GetActiveFormat().FormatNumber(this.core.AxisX.PixelToValue(x)),
@@ -817,14 +817,14 @@ namespace ChartFX.WinForms
 					front.Width += axisSize;
 					front.Height -= halfDist;
 					front.Y = front.Bottom - width + 1;
-					ChartUtilities.a(this, 0, -scroll, front, ChartAlignment.Stretch);
+					ChartUtilities.ScrollRectangle(this, 0, -scroll, front, ChartAlignment.Stretch);
 				}
 				else
 				{
 					front.Height += axisSize;
 					front.X += halfDist + 1;
 					front.Width = width - 1;
-					ChartUtilities.a(this, scroll, 0, front, ChartAlignment.Stretch);
+					ChartUtilities.ScrollRectangle(this, scroll, 0, front, ChartAlignment.Stretch);
 					Rectangle mark = front;
 					int markSize = (this.si.m_dwTypeProp & GalleryProp.Marker) != 0
 						? this.core.AllSeries.Attributes.markerSize

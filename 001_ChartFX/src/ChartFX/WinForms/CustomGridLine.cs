@@ -296,15 +296,15 @@ namespace ChartFX.WinForms
 				if(painter.m_bDetecting)
 				{
 					if(bHorizontal)
-						ChartUtilities.a(ref size);
+						ChartUtilities.Transpose(ref size);
 
-					Rectangle rcFill = ChartUtilities.a(ref rc, ref size, bHorizontal ? lineAlignment : align, bHorizontal ? align : lineAlignment, bHorizontal, false);
+					Rectangle rcFill = ChartUtilities.AlignRectangle(ref rc, ref size, bHorizontal ? lineAlignment : align, bHorizontal ? align : lineAlignment, bHorizontal, false);
 					gx.FillRectangle(painter.m_brushFill, rcFill);
 				}
 				else
 				{
 					if(bHorizontal)
-						ChartUtilities.a(ref rc);
+						ChartUtilities.Transpose(ref rc);
 
 					dt.DrawString(gx, textFont, sText, ref rc);
 				}
@@ -385,7 +385,7 @@ namespace ChartFX.WinForms
 			switch(commandId)
 			{
 			case CommandId.Font:
-				Font=ChartUtilities.a( Font, ref bRefresh );
+				Font=ChartUtilities.PickFont( Font, ref bRefresh );
 				break;
 			case CommandId.TextColor:
 			{

@@ -619,7 +619,7 @@ namespace ChartFX.WinForms
       }
 
       Color solidBack, otherColor;
-      ChartUtilities.b(backColor, out solidBack, out otherColor);
+      ChartUtilities.Get3DFaceColors(backColor, out solidBack, out otherColor);
 			control.CausesValidation = false;
       control.ForeColor = foreColor;
       // Only an opaque background is copied to the TextBox, which cannot show partial
@@ -679,7 +679,7 @@ namespace ChartFX.WinForms
         series *= 2;
 
       if (isVertical)
-        ChartUtilities.a(ref point, ref series);
+        ChartUtilities.Exchange(ref point, ref series);
 
       column = point + 1;
       row = this.showHeader ? series + 1 : series;
@@ -695,7 +695,7 @@ namespace ChartFX.WinForms
       point = this.GetColumnOffset(column - 1, false);
 
       if (isVertical)
-        ChartUtilities.a(ref point, ref series);
+        ChartUtilities.Exchange(ref point, ref series);
 
       // Rows are doubled for X/Y pairs. Halving turns a row back into a series; a header value of
       // -1 stays as it is.
@@ -1309,7 +1309,7 @@ namespace ChartFX.WinForms
       if (e.Button != MouseButtons.Left)
         return false;
 
-      int clicks = ChartUtilities.b(e);
+      int clicks = ChartUtilities.GetClickCount(e);
       if (clicks == 1)
       {
         if (this.horizontalState.scrollBar != null && this.horizontalState.scrollBar.IsHit (x, y))
@@ -1425,8 +1425,8 @@ namespace ChartFX.WinForms
 				case BarEvent.BestSize:
           {
             BarBestSize bispLok = (BarBestSize)param;
-            bool limitHeight = ChartUtilities.b(bispLok.nDockPos);
-            bool limitWidth = ChartUtilities.a(bispLok.nDockPos);
+            bool limitHeight = ChartUtilities.IsTopOrBottom(bispLok.nDockPos);
+            bool limitWidth = ChartUtilities.IsVertical(bispLok.nDockPos);
 
             int w = bispLok.rTotal.Width;
             int h = bispLok.rTotal.Height;
@@ -1555,7 +1555,7 @@ namespace ChartFX.WinForms
     {
       CommandId id = (CommandId)e.nID;
       if (id == CommandId.Font)
-        Font = ChartUtilities.a(Font, ref handled);
+        Font = ChartUtilities.PickFont(Font, ref handled);
       else if (id == CommandId.ToolLeft)
         Dock = (DockArea)e.nID2;
     }
@@ -1652,7 +1652,7 @@ namespace ChartFX.WinForms
       {
         // Row edges use proportional division of the content height so rounding is spread out
         // instead of piling up at the bottom.
-        rlineLok.Height = contentRect.Y + ChartUtilities.a(rown + 1, contentRect.Height, verticalState.VisibleCount) - rlineLok.Y;
+        rlineLok.Height = contentRect.Y + ChartUtilities.Prorate(rown + 1, contentRect.Height, verticalState.VisibleCount) - rlineLok.Y;
         rcline.Y = rlineLok.Y;
 
         // Alternate shading uses the absolute row, including the scroll offset, so the stripes
@@ -1690,7 +1690,7 @@ namespace ChartFX.WinForms
       int n = 0;
       while (n < horizontalState.VisibleCount)
       {
-        rectLok.Width = contentRect.X + ChartUtilities.a(n + 1, contentRect.Width, horizontalState.VisibleCount) - rectLok.X;
+        rectLok.Width = contentRect.X + ChartUtilities.Prorate(n + 1, contentRect.Width, horizontalState.VisibleCount) - rectLok.X;
         rcol.X = rectLok.X;
 
         if (interlaced == Interlaced.Vertical && (n + horizontalState.ScrollOffset) % 2 == 1)
@@ -1744,7 +1744,7 @@ namespace ChartFX.WinForms
       Rectangle vp = new Rectangle(gridRect.X, contentRect.Y, verticalState.CellSize, rowHeight);
       while (n < last)
       {
-        vp.Height = contentRect.Y + ChartUtilities.a(n - verticalState.ScrollOffset + 1, contentRect.Height, verticalState.VisibleCount) - vp.Y;
+        vp.Height = contentRect.Y + ChartUtilities.Prorate(n - verticalState.ScrollOffset + 1, contentRect.Height, verticalState.VisibleCount) - vp.Y;
 
         // Only even rows of a doubled pair start a label; the odd row belongs to the same series.
         if (!doubled || (n & 1) == 0)
@@ -1790,7 +1790,7 @@ namespace ChartFX.WinForms
       Rectangle vp = new Rectangle(contentRect.X, gridRect.Y, columnWidth, rowHeight);
       while (n < last)
       {
-        vp.Width = contentRect.X + ChartUtilities.a(n - horizontalState.ScrollOffset + 1, contentRect.Width, horizontalState.VisibleCount) - vp.X;
+        vp.Width = contentRect.X + ChartUtilities.Prorate(n - horizontalState.ScrollOffset + 1, contentRect.Width, horizontalState.VisibleCount) - vp.X;
 
         if (!doubled || (n & 1) == 0)
         {
@@ -1829,7 +1829,7 @@ namespace ChartFX.WinForms
       int row = verticalState.ScrollOffset;
       while (row < lastRow)
       {
-        vp.Height = contentRect.Y + ChartUtilities.a(row - verticalState.ScrollOffset + 1, height, verticalState.VisibleCount) - vp.Y;
+        vp.Height = contentRect.Y + ChartUtilities.Prorate(row - verticalState.ScrollOffset + 1, height, verticalState.VisibleCount) - vp.Y;
 
         // Rows above the grid are skipped. The first row past the bottom ends painting.
         if (vp.Bottom >= gridRect.Y)
@@ -1851,7 +1851,7 @@ namespace ChartFX.WinForms
           int column = horizontalState.ScrollOffset;
           while (column < lastColumn)
           {
-            vp.Width = contentRect.X + ChartUtilities.a(column - horizontalState.ScrollOffset + 1, width, horizontalState.VisibleCount) - vp.X;
+            vp.Width = contentRect.X + ChartUtilities.Prorate(column - horizontalState.ScrollOffset + 1, width, horizontalState.VisibleCount) - vp.X;
 
             if (vp.Right >= gridRect.X)
             {
@@ -2079,7 +2079,7 @@ namespace ChartFX.WinForms
       point = column;
 
       if (isVertical)
-        ChartUtilities.a(ref series, ref point);
+        ChartUtilities.Exchange(ref series, ref point);
 
       // With separate X values, even rows hold a series' X values and odd rows its Y values, so
       // the row is halved to get the series.
@@ -2188,10 +2188,10 @@ namespace ChartFX.WinForms
         AxisX axisX;
         AxisY axisY;
         ambient.GetSeriesAxes(series, out axisX, out axisY);
-        ChartUtilities.a(axisY.MeasureLabels(gx, font, true), ref maxCharSize);
+        ChartUtilities.EnlargeToFit(axisY.MeasureLabels(gx, font, true), ref maxCharSize);
 
         if (hasSeriesLabels)
-          ChartUtilities.a(axisX.MeasureLabels(gx, font, true), ref maxCharSize);
+          ChartUtilities.EnlargeToFit(axisX.MeasureLabels(gx, font, true), ref maxCharSize);
 
         series++;
       }
@@ -2387,8 +2387,8 @@ namespace ChartFX.WinForms
 
     private void SwapAxisStates()
     {
-      ChartUtilities.a(ref horizontalState.padding, ref verticalState.padding);
-      ChartUtilities.a(ref horizontalState.TotalCount, ref verticalState.TotalCount);
+      ChartUtilities.Exchange(ref horizontalState.padding, ref verticalState.padding);
+      ChartUtilities.Exchange(ref horizontalState.TotalCount, ref verticalState.TotalCount);
 
       var iLegendItemCollection = verticalState.labels;
       verticalState.labels = horizontalState.labels;

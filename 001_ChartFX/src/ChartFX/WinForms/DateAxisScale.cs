@@ -189,7 +189,7 @@ namespace ChartFX.WinForms
 					}
 				}
 			}
-			DateTime dateTime = ChartUtilities.a(value);
+			DateTime dateTime = ChartUtilities.ToDate(value);
 			if (this.monthly)
 			{
 				if (this.quarterly)
@@ -232,9 +232,9 @@ namespace ChartFX.WinForms
 			else
 			{
 				// This rounds up to the next whole multiple of Step.
-				dateTime = ChartUtilities.a(Math.Ceiling(value / this.Step) * this.Step);
+				dateTime = ChartUtilities.ToDate(Math.Ceiling(value / this.Step) * this.Step);
 			}
-			double first = ChartUtilities.a(dateTime);
+			double first = ChartUtilities.ToChartValue(dateTime);
 			return this.NextSample(true, first - value, ref first);
 		}
 
@@ -257,7 +257,7 @@ namespace ChartFX.WinForms
 
 		protected override double AdvanceValue(double value)
 		{
-			DateTime dateTime = ChartUtilities.a(value);
+			DateTime dateTime = ChartUtilities.ToDate(value);
 			if (this.monthly)
 			{
 				// AddMonths clamps the day, so Jan 31 becomes Feb 28. Without realigning to month
@@ -298,7 +298,7 @@ namespace ChartFX.WinForms
 			{
 				return value + this.Step;
 			}
-			return ChartUtilities.a(dateTime);
+			return ChartUtilities.ToChartValue(dateTime);
 		}
 
 		public string FormatLabel(double value, ValueFormat valueFormat)
@@ -307,7 +307,7 @@ namespace ChartFX.WinForms
 			{
 				return valueFormat.FormatNumber(value);
 			}
-			DateTime d = ChartUtilities.a(value);
+			DateTime d = ChartUtilities.ToDate(value);
 			int year = d.Year;
 			CultureInfo culture = valueFormat.Culture;
 			string format = this.labelFormat;

@@ -296,7 +296,7 @@ namespace ChartFX.WinForms
             this.ReleaseGraphics();
             if (brush != null)
             {
-                this.borderPen = ChartUtilities.a(brush);
+                this.borderPen = ChartUtilities.PenFromBrush(brush);
             }
             else
             {
@@ -312,7 +312,7 @@ namespace ChartFX.WinForms
                     Color shade2;
                     Color shade3;
                     Color shade4;
-                    ChartUtilities.a(color, out shade1, out shade2, out shade3, out shade4);
+                    ChartUtilities.GetShades(color, out shade1, out shade2, out shade3, out shade4);
                     this.darkPen = new Pen(shade1);
                     this.lightPen = new Pen(shade3);
                 }
@@ -323,7 +323,7 @@ namespace ChartFX.WinForms
             if (this.attributes.Shadow == Shadow.None)
             {
                 this.sideBrush = new SolidBrush(color);
-                this.sidePen = ChartUtilities.a(this.sideBrush);
+                this.sidePen = ChartUtilities.PenFromBrush(this.sideBrush);
                 return;
             }
             // Rotated lighting sets each face's brightness to (|z| + 50)% of the base colour,
@@ -338,27 +338,27 @@ namespace ChartFX.WinForms
                 Point3D normal;
                 this.IsVisible(50, 0, 0, out normal);
                 normal.z = Math.Abs(normal.z) + 50;
-                this.sideBrush = new SolidBrush(ChartUtilities.a(alpha, (red * normal.z) / 100, (green * normal.z) / 100, (blue * normal.z) / 100));
+                this.sideBrush = new SolidBrush(ChartUtilities.ColorFromArgb(alpha, (red * normal.z) / 100, (green * normal.z) / 100, (blue * normal.z) / 100));
                 this.IsVisible(0, -50, 0, out normal);
                 normal.z = Math.Abs(normal.z) + 50;
-                this.topBrush = new SolidBrush(ChartUtilities.a(alpha, (red * normal.z) / 100, (green * normal.z) / 100, (blue * normal.z) / 100));
+                this.topBrush = new SolidBrush(ChartUtilities.ColorFromArgb(alpha, (red * normal.z) / 100, (green * normal.z) / 100, (blue * normal.z) / 100));
                 this.IsVisible(0, 0, -50, out normal);
                 normal.z = Math.Abs(normal.z) + 50;
-                this.frontBrush = new SolidBrush(ChartUtilities.a(alpha, (red * normal.z) / 100, (green * normal.z) / 100, (blue * normal.z) / 100));
-                this.frontPen = ChartUtilities.a(this.frontBrush);
+                this.frontBrush = new SolidBrush(ChartUtilities.ColorFromArgb(alpha, (red * normal.z) / 100, (green * normal.z) / 100, (blue * normal.z) / 100));
+                this.frontPen = ChartUtilities.PenFromBrush(this.frontBrush);
             }
             else
             {
-                // Fixed or oblique shading takes its top and side colours from ChartUtilities.b.
+                // Fixed or oblique shading takes its top and side colours from ChartUtilities.Get3DFaceColors.
                 // frontBrush stays null, and callers then use their own brush for the front.
                 Color topColor;
                 Color sideColor;
-                ChartUtilities.b(color, out topColor, out sideColor);
+                ChartUtilities.Get3DFaceColors(color, out topColor, out sideColor);
                 this.sideBrush = new SolidBrush(sideColor);
                 this.topBrush = new SolidBrush(topColor);
             }
-            this.sidePen = ChartUtilities.a(this.sideBrush);
-            this.topPen = ChartUtilities.a(this.topBrush);
+            this.sidePen = ChartUtilities.PenFromBrush(this.sideBrush);
+            this.topPen = ChartUtilities.PenFromBrush(this.topBrush);
         }
 
         /// <summary>
@@ -508,13 +508,13 @@ namespace ChartFX.WinForms
             int bottom = to.y;
             if (to.y < from.y)
             {
-                ChartUtilities.a(ref top, ref bottom);
+                ChartUtilities.Exchange(ref top, ref bottom);
             }
             int left = from.x;
             int right = to.x;
             if (to.x < from.x)
             {
-                ChartUtilities.a(ref left, ref right);
+                ChartUtilities.Exchange(ref left, ref right);
             }
             int width = right - left;
             int height = bottom - top;
@@ -607,11 +607,11 @@ namespace ChartFX.WinForms
             }
             if (from.x > to.x)
             {
-                ChartUtilities.a(ref from.x, ref to.x);
+                ChartUtilities.Exchange(ref from.x, ref to.x);
             }
             if (from.z > to.z)
             {
-                ChartUtilities.a(ref from.z, ref to.z);
+                ChartUtilities.Exchange(ref from.z, ref to.z);
             }
             // When the box is upside down once the offsets are applied, y and the offsets swap and
             // change sign. The slant then stays on the same side.
@@ -659,7 +659,7 @@ namespace ChartFX.WinForms
             // horizontal bars. A pen is made from it here and disposed at the end.
             if (shadeBrush != null)
             {
-                shadePen = ChartUtilities.a(shadeBrush);
+                shadePen = ChartUtilities.PenFromBrush(shadeBrush);
                 if ((flags & Flag3D.Horizontal) == 0)
                 {
                     topFill = shadeBrush;
@@ -1306,7 +1306,7 @@ namespace ChartFX.WinForms
         /// <summary>
         /// Builds four base points. Indices 0 and 1 describe the start end of the axis, and indices
         /// 2 and 3 describe the far end. For a cone, each end is inset toward the axis by an amount
-        /// from ChartUtilities.a, based on offset, length and height.
+        /// from ChartUtilities.Prorate, based on offset, length and height.
         /// </summary>
         private static Point3D[] GetBaseOutline(ref Point3D from, ref Point3D to, int height, int offset, bool horizontal, bool isCone)
         {
@@ -1321,10 +1321,10 @@ namespace ChartFX.WinForms
                 if (height != 0)
                 {
                     int length = horizontal ? (to.x - from.x) : (to.y - from.y);
-                    startInsetZ = ChartUtilities.a(offset + length, halfDepth, height);
-                    endInsetZ = ChartUtilities.a(offset, halfDepth, height);
-                    startInsetX = ChartUtilities.a(offset + length, halfWidth, height);
-                    endInsetX = ChartUtilities.a(offset, halfWidth, height);
+                    startInsetZ = ChartUtilities.Prorate(offset + length, halfDepth, height);
+                    endInsetZ = ChartUtilities.Prorate(offset, halfDepth, height);
+                    startInsetX = ChartUtilities.Prorate(offset + length, halfWidth, height);
+                    endInsetX = ChartUtilities.Prorate(offset, halfWidth, height);
                 }
                 else
                 {
@@ -1569,7 +1569,7 @@ namespace ChartFX.WinForms
             Color shade2;
             Color shade3;
             Color shade4;
-            ChartUtilities.a(this.color, out shade1, out shade2, out shade3, out shade4);
+            ChartUtilities.GetShades(this.color, out shade1, out shade2, out shade3, out shade4);
             if (this.highlightBlend == null)
             {
                 // With blend factors 0, 1, 0, both ends show shade2 and the middle shows the base
@@ -1647,7 +1647,7 @@ namespace ChartFX.WinForms
                 RotateAround(ref to, centerX, centerY);
                 if (from.x > to.x)
                 {
-                    ChartUtilities.a(ref from.x, ref to.x);
+                    ChartUtilities.Exchange(ref from.x, ref to.x);
                 }
                 if (odd)
                 {
@@ -1667,14 +1667,14 @@ namespace ChartFX.WinForms
             int count;
             double step;
             // With a non-zero height, the base and the top are both inset toward the axis using
-            // ChartUtilities.a with offset and offset + length, as GetBaseOutline does for cones.
+            // ChartUtilities.Prorate with offset and offset + length, as GetBaseOutline does for cones.
             if (height != 0)
             {
-                int insetX = ChartUtilities.a(offset, halfWidth, height);
-                int insetZ = ChartUtilities.a(offset, halfDepth, height);
+                int insetX = ChartUtilities.Prorate(offset, halfWidth, height);
+                int insetZ = ChartUtilities.Prorate(offset, halfDepth, height);
                 count = BuildBase(sides, centerX, to.y, centerZ, halfWidth - insetX, halfDepth - insetZ, basePoints, out step, -1);
-                insetX = ChartUtilities.a(offset + length, halfWidth, height);
-                insetZ = ChartUtilities.a(offset + length, halfDepth, height);
+                insetX = ChartUtilities.Prorate(offset + length, halfWidth, height);
+                insetZ = ChartUtilities.Prorate(offset + length, halfDepth, height);
                 if (horizontal)
                 {
                     // The shape ends in a single point when the remaining height equals the
@@ -1771,7 +1771,7 @@ namespace ChartFX.WinForms
                     // After the swap, index already holds the next vertex.
                     if (inverted)
                     {
-                        ChartUtilities.a(ref index, ref next);
+                        ChartUtilities.Exchange(ref index, ref next);
                     }
                     FillSidePlane(pointed, plane, ref from, ref to, basePoints, topPoints, index, next);
                     if (horizontal)
@@ -1828,10 +1828,10 @@ namespace ChartFX.WinForms
                     if (effect == BorderEffect.Raised)
                     {
                         // For a raised border, the slanted edge uses the shade of the side at a
-                        // quarter turn. The pen returned by ChartUtilities.a is new, so it is
+                        // quarter turn. The pen returned by ChartUtilities.CreateEdgePen is new, so it is
                         // disposed after use.
                         Color edgeColor = ShadeColor(count / 4, alpha, red, green, blue, count, half, divisor);
-                        edgePen = ChartUtilities.a(pen, edgeColor, effect);
+                        edgePen = ChartUtilities.CreateEdgePen(pen, edgeColor, effect);
                     }
                     else
                     {
@@ -2001,7 +2001,7 @@ namespace ChartFX.WinForms
         private static Color ShadeColor(int index, int alpha, int red, int green, int blue, int count, int half, int divisor)
         {
             int distance = (index < half) ? index : (count - index);
-            return ChartUtilities.a(alpha, red - ((distance * red * 4) / divisor), green - ((distance * green * 4) / divisor), blue - ((distance * blue * 4) / divisor));
+            return ChartUtilities.ColorFromArgb(alpha, red - ((distance * red * 4) / divisor), green - ((distance * green * 4) / divisor), blue - ((distance * blue * 4) / divisor));
         }
 
         /// <summary>
@@ -2035,7 +2035,7 @@ namespace ChartFX.WinForms
             Color shade2;
             Color shade3;
             Color shade4;
-            ChartUtilities.a(color, out shade1, out shade2, out shade3, out shade4);
+            ChartUtilities.GetShades(color, out shade1, out shade2, out shade3, out shade4);
             gradient.CenterColor = shade4;
             // The gradient highlight sits one third down from the top, at the horizontal centre.
             gradient.CenterPoint = new PointF(x + (width / 2), y + (height / 3));
@@ -2111,7 +2111,7 @@ namespace ChartFX.WinForms
             Color shade2;
             Color shade3;
             Color shade4;
-            ChartUtilities.a(this.color, out shade1, out shade2, out shade3, out shade4);
+            ChartUtilities.GetShades(this.color, out shade1, out shade2, out shade3, out shade4);
             pen.Alignment = PenAlignment.Inset;
             GraphicsPath path;
             Blend blend;

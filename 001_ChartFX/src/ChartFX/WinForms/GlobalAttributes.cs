@@ -83,8 +83,8 @@ namespace ChartFX.WinForms
 			base.Dispose();
 			if ( this.seriesAttributes != null)
 				((IDisposable)this.seriesAttributes).Dispose();
-			ChartUtilities.a( ref this.attributes.pointLabels.font, false);
-			ChartUtilities.a( ref this.attributes.markerFont, true);
+			ChartUtilities.ReleaseFont( ref this.attributes.pointLabels.font, false);
+			ChartUtilities.ReleaseFont( ref this.attributes.markerFont, true);
 			this.galleryTypes = null;
 		}
 

@@ -146,7 +146,7 @@ namespace ChartFX.WinForms
             base.Dispose(disposing);
             this.ambientFont.Dispose();
             // Custom items are created lazily and may still be null here.
-            ChartUtilities.a(this.customItems);
+            ChartUtilities.TryDispose(this.customItems);
         }
 
         private void RequestRepaint(RepaintFlags repaintFlags)
@@ -392,7 +392,7 @@ namespace ChartFX.WinForms
                     return;
 
                 case CommandId.Font:
-                    this.Font = ChartUtilities.a(this.Font, ref handled);
+                    this.Font = ChartUtilities.PickFont(this.Font, ref handled);
                     return;
             }
         }
@@ -575,7 +575,7 @@ namespace ChartFX.WinForms
                 if (painter.m_bDetecting)
                 {
                     Size labelSize = gx.MeasureString(label, font).ToSize();
-                    Rectangle labelRect = ChartUtilities.a(ref textRect, ref labelSize, alignment, lineAlignment, false, alignment == StringAlignment.Far);
+                    Rectangle labelRect = ChartUtilities.AlignRectangle(ref textRect, ref labelSize, alignment, lineAlignment, false, alignment == StringAlignment.Far);
                     gx.FillRectangle(painter.m_brushFill, labelRect);
                 }
                 else
@@ -605,7 +605,7 @@ namespace ChartFX.WinForms
                     if (painter.m_bDetecting)
                     {
                         Size keySize = gx.MeasureString(key, font).ToSize();
-                        Rectangle rect = ChartUtilities.a(ref keyRect, ref keySize, StringAlignment.Near, StringAlignment.Near, false, alignment == StringAlignment.Far);
+                        Rectangle rect = ChartUtilities.AlignRectangle(ref keyRect, ref keySize, StringAlignment.Near, StringAlignment.Near, false, alignment == StringAlignment.Far);
                         gx.FillRectangle(painter.m_brushFill, rect);
                     }
                     else
@@ -815,14 +815,14 @@ namespace ChartFX.WinForms
             // markerWidth or the font height once RecalcLayout has run.
             int maxColumns = Math.Min(this.itemCount, size.Width / this.itemWidth);
             int maxRows = Math.Min(this.itemCount, height / this.itemHeight);
-            if (ChartUtilities.a(dock))
+            if (ChartUtilities.IsVertical(dock))
             {
                 if (maxRows == 0)
                 {
                     columns = rows = 0;
                     return;
                 }
-                // When ChartUtilities.a(dock) holds, the grid fills column by column. It takes as
+                // When ChartUtilities.IsVertical(dock) holds, the grid fills column by column. It takes as
                 // many rows as fit and rounds the column count up. Example: 7 items and 3 rows
                 // give 3 columns, then rows = ceil(7/3) = 3.
                 columns = ((this.itemCount + maxRows) - 1) / maxRows;
@@ -886,12 +886,12 @@ namespace ChartFX.WinForms
             // the spare space. It never shrinks below the measured item size. Row and column
             // counts must be nonzero here, and callers check this first.
             cellHeight = this.itemHeight;
-            if (ChartUtilities.b(base.Dock) || (this.contentLayout == ChartFX.WinForms.ContentLayout.Center))
+            if (ChartUtilities.IsTopOrBottom(base.Dock) || (this.contentLayout == ChartFX.WinForms.ContentLayout.Center))
             {
                 cellHeight = Math.Max(cellHeight, rect.Height / this.rowCount);
             }
             cellWidth = this.itemWidth;
-            if (ChartUtilities.a(base.Dock) || (this.contentLayout == ChartFX.WinForms.ContentLayout.Center))
+            if (ChartUtilities.IsVertical(base.Dock) || (this.contentLayout == ChartFX.WinForms.ContentLayout.Center))
             {
                 cellWidth = Math.Max(cellWidth, rect.Width / this.columnCount);
             }

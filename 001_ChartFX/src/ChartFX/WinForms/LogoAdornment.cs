@@ -476,7 +476,7 @@ namespace ChartFX.WinForms
                 snapshot.Dispose();
                 snapshot = null;
             }
-            ChartUtilities.a(container);
+            ChartUtilities.TryDispose(container);
         }
 
         HitType IHitTestElement.HitType

@@ -138,7 +138,7 @@ namespace ChartFX.WinForms {
                 if (ud.GetSeriesAttributes(nSeriesToDraw).Visible) {
                     string s = labels[nSeriesToDraw];
                     if (b90) {
-                        p3D.z = dz*nSeriesToDraw + ChartUtilities.a(dz, nSeriesToDraw, nSeries);
+                        p3D.z = dz*nSeriesToDraw + ChartUtilities.Prorate(dz, nSeriesToDraw, nSeries);
                     } else {
                         // Labels sit at the middle of their series band, for example 33*1 + 16 =
                         // 49 for series 1 when the band is 33.
@@ -200,23 +200,23 @@ namespace ChartFX.WinForms {
             IAmbient a = u;
             zt szt = a.ScaleInfo;
             Rectangle r = szt.m_rcChart;
-            ChartUtilities.a(gx, ref r, watermark, ChartUtilities.de.e, u.PlotAreaColor, opacity);
+            ChartUtilities.DrawImage(gx, ref r, watermark, ChartUtilities.ImagePlacement.Center, u.PlotAreaColor, opacity);
 
-            Version cfxVer = ChartUtilities.a();
+            Version cfxVer = ChartUtilities.GetVersion();
             string cfxVersion = String.Format(a.Culture, "Chart FX {0}.{1}.{2}.{3}", cfxVer.Major, cfxVer.Minor, cfxVer.Build, cfxVer.Revision);
             Version dotNetVer = System.Environment.Version;
             string dotNetVersion = String.Format(a.Culture, "Framework {0}.{1}.{2}.{3}", dotNetVer.Major, dotNetVer.Minor, dotNetVer.Build, dotNetVer.Revision);
             r = szt.m_rcControl;
             // Text alpha follows the given opacity scaled from 0..1 to 0..255; an opacity of 0.5
             // gives alpha 127.
-            DrawText dt = new DrawText(ChartUtilities.a((int)(opacity * 255), 0, 0, 0), StringAlignment.Far, StringAlignment.Far);
+            DrawText dt = new DrawText(ChartUtilities.ColorFromArgb((int)(opacity * 255), 0, 0, 0), StringAlignment.Far, StringAlignment.Far);
             dt.DrawString(gx, ((IAmbientDisplay)a).AmbientFont, dotNetVersion + " - " + cfxVersion, ref r);
             dt.Dispose();
             string registeredMsg = a.GetStringFromTable("Serial");
             // The registration text is a culture-formatted template from the string table with the
             // license value as its first argument.
             registeredMsg = String.Format(a.Culture, registeredMsg, u.License.d());
-            dt = new DrawText(ChartUtilities.a((int)(opacity * 255), 0, 0, 0), StringAlignment.Far, StringAlignment.Near);
+            dt = new DrawText(ChartUtilities.ColorFromArgb((int)(opacity * 255), 0, 0, 0), StringAlignment.Far, StringAlignment.Near);
             dt.DrawString(gx, ((IAmbientDisplay)a).AmbientFont, registeredMsg, ref r);
             dt.Dispose();
         }
@@ -323,7 +323,7 @@ namespace ChartFX.WinForms {
                 // Borders are drawn at least 3 pixels wide during detection so thin outlines
                 // remain easy to hit; everything is black so it always differs from the white
                 // reset pixel.
-                m_penBorder = ChartUtilities.a(Color.Black, Math.Max(3, (int)uk.border.width));
+                m_penBorder = ChartUtilities.CreatePen(Color.Black, Math.Max(3, (int)uk.border.width));
                 m_brushFill = Brushes.Black;
                 m_penMarker = Pens.Black;
                 m_penMarkerLeft = Pens.Black;
@@ -393,7 +393,7 @@ namespace ChartFX.WinForms {
                     paintInfo.adornmentInfo.ptOffset = ptAdOffset;
                     paintInfo.adornmentInfo.host = ud;
                     paintInfo.paintBar = gm;
-                    ChartUtilities.a(ref paintInfo, ref rc, adornmentCurr, colBack);
+                    ChartUtilities.PaintPlotBackground(ref paintInfo, ref rc, adornmentCurr, colBack);
                 } /*if*/
             } /*if*/
 

@@ -187,7 +187,7 @@ namespace ChartFX.WinForms {
 			// crossing with a vertical edge and is skipped.
 			if(count>=2)return;
 			else if(segment.right==segment.left)return;
-			y=segment.top+ChartUtilities.a(segment.bottom-segment.top,x-segment.left,segment.right-segment.left);
+			y=segment.top+ChartUtilities.Prorate(segment.bottom-segment.top,x-segment.left,segment.right-segment.left);
 			if(y<visible.top||y>visible.bottom)return;
 			points[count++]=new System.Drawing.Point(x,y);
 		}
@@ -197,7 +197,7 @@ namespace ChartFX.WinForms {
 			// meets a horizontal edge at one point.
 			if(count>=2)return;
 			else if(segment.top==segment.bottom)return;
-			x=segment.left+ChartUtilities.a(segment.right-segment.left,y-segment.top,segment.bottom-segment.top);
+			x=segment.left+ChartUtilities.Prorate(segment.right-segment.left,y-segment.top,segment.bottom-segment.top);
 			if(x<visible.left||x>visible.right)return;
 			points[count++]=new System.Drawing.Point(x,y);
 		}
@@ -254,7 +254,7 @@ namespace ChartFX.WinForms {
 			}
 			// With two edge crossings, orders them so the one nearer the segment's start X comes
 			// first, keeping the output in drawing order from start to end.
-			if(count==2 && System.Math.Abs(points[0].X-segment.left)>System.Math.Abs(points[1].X-segment.left))ChartUtilities.a(ref points[0], ref points[1]);
+			if(count==2 && System.Math.Abs(points[0].X-segment.left)>System.Math.Abs(points[1].X-segment.left))ChartUtilities.Exchange(ref points[0], ref points[1]);
 			// The segment end is always appended after any edge crossings, so points needs room
 			// for up to three entries.
 			points[count].X=segment.right;

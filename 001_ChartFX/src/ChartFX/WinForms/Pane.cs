@@ -225,7 +225,7 @@ namespace ChartFX.WinForms
       if (fill && (painter.m_wPaintBar & PaintBar.Background) != 0)
       {
         painter.m_gx.CurrentObject = this;
-        ChartUtilities.a(painter.m_gx, ref bounds, adornment, fillColor);
+        ChartUtilities.PaintPlotBackground(painter.m_gx, ref bounds, adornment, fillColor);
         painter.m_gx.CurrentObject = null;
       }
 
@@ -713,10 +713,10 @@ namespace ChartFX.WinForms
           ((Chart) ambient).BackColor = paletteColor;
         else if (this.backColor.IsFromAmbient)
         {
-          ((Chart) ambient).PlotAreaColor = ChartUtilities.a((int) ((Chart) ambient).PlotAreaColor.A, ambient.GetPaletteColor(args.nID2));
+          ((Chart) ambient).PlotAreaColor = ChartUtilities.ApplyAlpha((int) ((Chart) ambient).PlotAreaColor.A, ambient.GetPaletteColor(args.nID2));
         }
         else
-          this.BackColor = ChartUtilities.a((int) this.backColor.Get(null).A, paletteColor);
+          this.BackColor = ChartUtilities.ApplyAlpha((int) this.backColor.Get(null).A, paletteColor);
         break;
       default:
         args.bContinue = true;

@@ -164,10 +164,10 @@ namespace ChartFX.WinForms
 					Color clrForeground = this.TextColor;
 					// Only the palette colour is taken; the alpha of the current text colour is
 					// kept.
-					TextColor = ChartUtilities.a((int) clrForeground.A, m_Ambient.GetPaletteColor(e.nID2));
+					TextColor = ChartUtilities.ApplyAlpha((int) clrForeground.A, m_Ambient.GetPaletteColor(e.nID2));
 					break;
 				case CommandId.Font:
-					Font = ChartUtilities.a(this.Font, ref bRepaint);
+					Font = ChartUtilities.PickFont(this.Font, ref bRepaint);
 					break;
 				default:
 					e.bContinue = true;
@@ -515,7 +515,7 @@ namespace ChartFX.WinForms
 			// Vertical bounds are changed after indentation, which is worked out along the band's
 			// length.
 			if (isVertical)
-				ChartUtilities.a(ref bounds);
+				ChartUtilities.Transpose(ref bounds);
 
 			int nAngle;
 			// The angle is in tenths of a degree: 900 is 90 degrees for the left side, 2700 is 270
@@ -558,7 +558,7 @@ namespace ChartFX.WinForms
 			if (bTranslateBounds)
 			{
 				if (IsVertical)
-					ChartUtilities.a(ref rect);
+					ChartUtilities.Transpose(ref rect);
 			}
 			return rect;
 		}
@@ -577,7 +577,7 @@ namespace ChartFX.WinForms
 				var size = CalculateTextBounds(im, false);
 				// nWidth keeps the widest title seen so far across calls.
 				nWidth = Math.Max(nWidth, size.Width);
-				ChartUtilities.a(ref rect, repaintFlag & flags, size.Height);
+				ChartUtilities.Deflate(ref rect, repaintFlag & flags, size.Height);
 			}
 		}
 		internal static RepaintFlags GetRepaintFlag(DockArea index)
@@ -656,7 +656,7 @@ namespace ChartFX.WinForms
 		{
 			get
 			{
-				return ChartUtilities.a(m_eDock);
+				return ChartUtilities.IsVertical(m_eDock);
 			}
 		}
 		internal DockArea Dock

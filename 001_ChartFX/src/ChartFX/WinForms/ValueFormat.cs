@@ -214,7 +214,7 @@ namespace ChartFX.WinForms
 				case AxisFormat.Time:
 				case AxisFormat.DateTime:
 					{
-						return this.FormatDateTime(ChartUtilities.a(d), culture);
+						return this.FormatDateTime(ChartUtilities.ToDate(d), culture);
 					}
 			}
 
@@ -270,7 +270,7 @@ namespace ChartFX.WinForms
 					{
 						// Dates are parsed with the culture and converted to the chart's numeric
 						// value.
-						return ChartUtilities.a(DateTime.Parse(s, culture));
+						return ChartUtilities.ToChartValue(DateTime.Parse(s, culture));
 					}
 			}
 

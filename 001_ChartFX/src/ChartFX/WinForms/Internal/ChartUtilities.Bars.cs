@@ -51,7 +51,7 @@ namespace ChartFX.WinForms
 
 		/// <summary>Draws the frame of a drop-down control as a combo box has it, a sunken border
 		/// with the drop-down button on the right, and returns the area left for the item.</summary>
-		public static Rectangle a(Graphics g, Rectangle rect, bool enabled)
+		public static Rectangle DrawComboFrame(Graphics g, Rectangle rect, bool enabled)
 		{
 			ControlPaint.DrawBorder3D(g, rect, Border3DStyle.Sunken);
 			Rectangle inside = rect;

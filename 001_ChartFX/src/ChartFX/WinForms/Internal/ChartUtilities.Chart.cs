@@ -11,25 +11,25 @@ namespace ChartFX.WinForms
 	internal static partial class ChartUtilities
 	{
 		/// <summary>An object of the chart's resources; null when the set holds none under that name.</summary>
-		public static object a(ResourceSet resourceSet, string name, bool ignoreCase)
+		public static object GetResourceObject(ResourceSet resourceSet, string name, bool ignoreCase)
 		{
 			return GetResource(resourceSet, name, ignoreCase);
 		}
 
 		/// <summary>Releases a font: disposed when dispose is true (a font the chart made itself), and cleared.</summary>
-		public static void a(ref Font font, bool dispose)
+		public static void ReleaseFont(ref Font font, bool dispose)
 		{
 			DisposeAndClear(ref font, dispose);
 		}
 
 		/// <summary>A graphics object on the control.</summary>
-		public static IGraphicsEx b(object control)
+		public static IGraphicsEx CreateGraphics(object control)
 		{
 			return new GraphicsEx(((Control)control).CreateGraphics());
 		}
 
 		/// <summary>A text placed into an info string; a title takes it on a single line.</summary>
-		public static string a(CultureInfo culture, string text, GetInfoStringFlag flags)
+		public static string ToInfoStringText(CultureInfo culture, string text, GetInfoStringFlag flags)
 		{
 			if ((flags & GetInfoStringFlag.Title) != 0)
 				return text.Replace("\r\n", " ").Replace('\n', ' ');
@@ -37,7 +37,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>The click that shows the credits banner: a left click with Ctrl, Shift and Alt held.</summary>
-		public static bool a(MouseEventArgs e)
+		public static bool IsCreditsClick(MouseEventArgs e)
 		{
 			return e.Button == MouseButtons.Left && e.Clicks == 1
 				&& Control.ModifierKeys == (Keys.Control | Keys.Shift | Keys.Alt);
@@ -53,7 +53,7 @@ namespace ChartFX.WinForms
 		/// Moves the contents of a rectangle of the control by dx, dy. The rectangle is painted
 		/// again, which gives the moved contents and fills what the move uncovers.
 		/// </summary>
-		public static void a(Control control, int dx, int dy, Rectangle rect, ChartAlignment flags)
+		public static void ScrollRectangle(Control control, int dx, int dy, Rectangle rect, ChartAlignment flags)
 		{
 			if ((flags & ChartAlignment.Stretch) != 0)
 				control.Invalidate(rect);

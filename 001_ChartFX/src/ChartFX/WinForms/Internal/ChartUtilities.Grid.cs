@@ -8,19 +8,19 @@ namespace ChartFX.WinForms
 	internal static partial class ChartUtilities
 	{
 		/// <summary>Disposes the object when it is disposable; null is left alone.</summary>
-		public static void a(object obj)
+		public static void TryDispose(object obj)
 		{
 			DisposeObject(obj);
 		}
 
 		/// <summary>The number of clicks of a mouse press (2 for a double click).</summary>
-		public static int b(MouseEventArgs e)
+		public static int GetClickCount(MouseEventArgs e)
 		{
 			return e.Clicks;
 		}
 
 		/// <summary>Widens max to hold size.</summary>
-		public static void a(Size size, ref Size max)
+		public static void EnlargeToFit(Size size, ref Size max)
 		{
 			if (size.Width > max.Width)
 				max.Width = size.Width;
@@ -33,7 +33,7 @@ namespace ChartFX.WinForms
 		/// swap Near and Far (right to left, or upside down). rect.Right and rect.Bottom count as
 		/// inside.
 		/// </summary>
-		public static Rectangle a(ref Rectangle rect, ref Size size, StringAlignment horzAlignment, StringAlignment vertAlignment, bool invertVert, bool invertHorz)
+		public static Rectangle AlignRectangle(ref Rectangle rect, ref Size size, StringAlignment horzAlignment, StringAlignment vertAlignment, bool invertVert, bool invertHorz)
 		{
 			Rectangle result = new Rectangle(0, 0, size.Width, size.Height);
 

@@ -39,13 +39,13 @@ namespace ChartFX.WinForms
 			b = t;
 		}
 
-		public static void a<T>(ref T a, ref T b)
+		public static void Exchange<T>(ref T a, ref T b)
 		{
 			Swap(ref a, ref b);
 		}
 
 		/// <summary>Hands back the rectangle worked on as the result.</summary>
-		public static void a(out Rectangle result, ref Rectangle worked)
+		public static void CopyRectangle(out Rectangle result, ref Rectangle worked)
 		{
 			result = worked;
 		}
@@ -138,13 +138,13 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>True for a side dock (left or right), where bars stand upright.</summary>
-		public static bool a(DockArea dock)
+		public static bool IsVertical(DockArea dock)
 		{
 			return !IsHorizontal(dock);
 		}
 
 		/// <summary>True for a top or bottom dock.</summary>
-		public static bool b(DockArea dock)
+		public static bool IsTopOrBottom(DockArea dock)
 		{
 			return IsHorizontal(dock);
 		}
@@ -175,7 +175,7 @@ namespace ChartFX.WinForms
 				rect.Height -= size;
 		}
 
-		public static void a(ref Rectangle rect, RepaintFlags sides, int size)
+		public static void Deflate(ref Rectangle rect, RepaintFlags sides, int size)
 		{
 			DeflateRectangle(ref rect, sides, size);
 		}
@@ -196,25 +196,25 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>A size turned on its side.</summary>
-		public static void a(ref Size size)
+		public static void Transpose(ref Size size)
 		{
 			size = new Size(size.Height, size.Width);
 		}
 
 		/// <summary>A rectangle turned on its side about its centre.</summary>
-		public static void a(ref Rectangle rect)
+		public static void Transpose(ref Rectangle rect)
 		{
 			int cx = rect.X + rect.Width / 2;
 			int cy = rect.Y + rect.Height / 2;
 			rect = new Rectangle(cx - rect.Height / 2, cy - rect.Width / 2, rect.Height, rect.Width);
 		}
 
-		public static Color a(int alpha, Color color)
+		public static Color ApplyAlpha(int alpha, Color color)
 		{
 			return WithAlpha(alpha, color);
 		}
 
-		public static Font a(Font font, ref bool ok)
+		public static Font PickFont(Font font, ref bool ok)
 		{
 			return ChooseFont(font, ref ok);
 		}
@@ -276,20 +276,20 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>The top (lighter) and side (darker) faces of a 3D shape of the given colour.</summary>
-		public static void b(Color color, out Color topColor, out Color sideColor)
+		public static void Get3DFaceColors(Color color, out Color topColor, out Color sideColor)
 		{
 			topColor = Color.FromArgb(color.A, ControlPaint.Light(color));
 			sideColor = Color.FromArgb(color.A, ControlPaint.Dark(color));
 		}
 
 		/// <summary>A colour from alpha and components, each kept within 0..255.</summary>
-		public static Color a(int alpha, int red, int green, int blue)
+		public static Color ColorFromArgb(int alpha, int red, int green, int blue)
 		{
 			return Color.FromArgb(Clamp(alpha), Clamp(red), Clamp(green), Clamp(blue));
 		}
 
 		/// <summary>The four shades of a colour for raised and rounded bodies, darkest to lightest, keeping its alpha.</summary>
-		public static void a(Color color, out Color darkest, out Color dark, out Color light, out Color lightest)
+		public static void GetShades(Color color, out Color darkest, out Color dark, out Color light, out Color lightest)
 		{
 			darkest = Color.FromArgb(color.A, ControlPaint.DarkDark(color));
 			dark = Color.FromArgb(color.A, ControlPaint.Dark(color));
@@ -298,22 +298,23 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>A new one-pixel pen in the brush's colour (or painting with the brush).</summary>
-		public static Pen a(Brush brush)
+		public static Pen PenFromBrush(Brush brush)
 		{
 			SolidBrush solid = brush as SolidBrush;
 			return solid != null ? new Pen(solid.Color) : new Pen(brush);
 		}
 
 		/// <summary>A new pen like pen, in the given colour (the edge shade the border effect asks for).</summary>
-		public static Pen a(Pen pen, Color color, BorderEffect effect)
+		public static Pen CreateEdgePen(Pen pen, Color color, BorderEffect effect)
 		{
 			Pen edge = new Pen(color, pen.Width);
 			edge.DashStyle = pen.DashStyle;
 			return edge;
 		}
 
-		/// <summary>How far a cone or pyramid narrows at position along its height: half at the tip.</summary>
-		public static int a(int position, int half, int height)
+		/// <summary>half * position / height, rounded: how far a cone or pyramid narrows at position along its height
+		/// (half at the tip), or where a grid line falls among evenly shared rows or columns.</summary>
+		public static int Prorate(int position, int half, int height)
 		{
 			return MulDiv(half, position, height);
 		}
@@ -400,7 +401,7 @@ namespace ChartFX.WinForms
 		// --- owner-drawn menu items ---
 
 		/// <summary>A menu's draw request as a command item's: font null takes the menu's font.</summary>
-		public static DrawItemCmdEventArgs a(DrawItemEventArgs e, Font font, int index)
+		public static DrawItemCmdEventArgs ToCommandArgs(DrawItemEventArgs e, Font font, int index)
 		{
 			DrawItemCmdState state = 0;
 			if ((e.State & DrawItemState.Selected) != 0)
@@ -415,7 +416,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>A menu's measure request as a command item's, starting from the menu's own sizes.</summary>
-		public static MeasureItemCmdEventArgs a(MeasureItemEventArgs e, Font font, int index, int subIndex)
+		public static MeasureItemCmdEventArgs ToCommandArgs(MeasureItemEventArgs e, Font font, int index, int subIndex)
 		{
 			MeasureItemCmdEventArgs args = new MeasureItemCmdEventArgs(e.Graphics, font, index, subIndex);
 			args.ItemWidth = e.ItemWidth;

@@ -8,26 +8,26 @@ namespace ChartFX.WinForms
 	/// <summary>The helpers the painter and the panes call under short names.</summary>
 	internal static partial class ChartUtilities
 	{
-		/// <summary>How an image is placed in a rectangle: e, centred (and shrunk to fit when larger).</summary>
-		internal enum de
+		/// <summary>How an image is placed in a rectangle: Center, centred (and shrunk to fit when larger).</summary>
+		internal enum ImagePlacement
 		{
-			e = 0,
+			Center = 0,
 		}
 
 		/// <summary>A solid pen of the colour and width.</summary>
-		public static Pen a(Color color, int width)
+		public static Pen CreatePen(Color color, int width)
 		{
 			return new Pen(color, width);
 		}
 
 		/// <summary>Paints the background of rect, with the adornment when there is one, else with the colour.</summary>
-		public static void a(ref PaintInfo paintInfo, ref Rectangle rect, IAdornment background, Color backColor)
+		public static void PaintPlotBackground(ref PaintInfo paintInfo, ref Rectangle rect, IAdornment background, Color backColor)
 		{
 			PaintBackground(ref paintInfo, ref rect, background, backColor);
 		}
 
 		/// <summary>Fills a plot area (a pane's) with its background adornment when it has one, else with the colour.</summary>
-		public static void a(IGraphicsEx gx, ref Rectangle rect, IAdornment background, Color backColor)
+		public static void PaintPlotBackground(IGraphicsEx gx, ref Rectangle rect, IAdornment background, Color backColor)
 		{
 			PaintInfo paintInfo = default(PaintInfo);
 			paintInfo.gx = gx;
@@ -35,7 +35,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>The version of the chart library.</summary>
-		public static Version a()
+		public static Version GetVersion()
 		{
 			return typeof(ChartUtilities).Assembly.GetName().Version;
 		}
@@ -44,7 +44,7 @@ namespace ChartFX.WinForms
 		/// Draws an image in rect as the placement says, at the opacity given (0..1), leaving out the
 		/// pixels of the colour it is laid over.
 		/// </summary>
-		public static void a(IGraphicsEx gx, ref Rectangle rect, Image image, de placement, Color backColor, float opacity)
+		public static void DrawImage(IGraphicsEx gx, ref Rectangle rect, Image image, ImagePlacement placement, Color backColor, float opacity)
 		{
 			Size size = image.Size;
 			if (size.Width > rect.Width || size.Height > rect.Height)

@@ -30,13 +30,13 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>A chart value (OLE automation date) as a date.</summary>
-		public static DateTime a(double d)
+		public static DateTime ToDate(double d)
 		{
 			return DateTime.FromOADate(d);
 		}
 
 		/// <summary>A date as a chart value (OLE automation date).</summary>
-		public static double a(DateTime d)
+		public static double ToChartValue(DateTime d)
 		{
 			return d.ToOADate();
 		}
