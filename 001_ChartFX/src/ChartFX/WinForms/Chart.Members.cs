@@ -50,7 +50,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>The attributes of a series; -1 gives the global attributes.</summary>
-		internal SeriesAttributes a(int series)
+		internal SeriesAttributes GetSeries(int series)
 		{
 			return GetSeriesAttributes(series);
 		}
@@ -66,7 +66,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>The text of a point label or tooltip built from a mask such as "%s %v".</summary>
-		internal string a(string mask, HitType hit, int series, int point, GetInfoStringFlag flags)
+		internal string BuildInfoString(string mask, HitType hit, int series, int point, GetInfoStringFlag flags)
 		{
 			return GetInfoString(mask, hit, series, point, flags);
 		}
@@ -299,7 +299,7 @@ namespace ChartFX.WinForms
 		#region Resources
 
 		/// <summary>An image of the chart's resources; null when the resources hold none under that name.</summary>
-		internal static object a(string name, bool ignoreCase)
+		internal static object GetImageResource(string name, bool ignoreCase)
 		{
 			return GetImage(name, ignoreCase);
 		}

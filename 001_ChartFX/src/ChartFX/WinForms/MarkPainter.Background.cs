@@ -190,7 +190,7 @@ namespace ChartFX.WinForms {
             if (uz == null) {
                 // The watermark image is loaded once into the static field; if loading yields null
                 // it is retried on the next call and nothing is drawn.
-                uz = (Image)Chart.a("Watermark.png", true);
+                uz = (Image)Chart.GetImageResource("Watermark.png", true);
             }
 
             Image watermark = uz;

@@ -72,7 +72,7 @@ namespace ChartFX.WinForms {
 					offset.X+=dx;
 				}
 			}
-			text= m_attributesThis.pointLabels.format!=null?ud.a(m_attributesThis.pointLabels.format,HitType.PointLabels,
+			text= m_attributesThis.pointLabels.format!=null?ud.BuildInfoString(m_attributesThis.pointLabels.format,HitType.PointLabels,
 				m_currentSeries,m_currentPoint,ChartFX.WinForms.Internal.GetInfoStringFlag.None):m_axisY.GetActiveFormat().FormatNumber(value/m_axisY.ScaleUnit);
 			// A host handler may change the text or return null; null suppresses drawing.
 			text=GetPointLabelFromEvent(m_axisY,text,m_currentSeries,m_currentPoint);
