@@ -358,7 +358,7 @@ namespace ChartFX.WinForms
 			}
 			if (rebuild)
 			{
-				ChartCommandRenderer.a (this, rebuildItems, refreshBars);
+				ChartCommandRenderer.LoadCommands (this, rebuildItems, refreshBars);
 			}
 		}
 

@@ -33,7 +33,7 @@ namespace ChartFX.WinForms
 		/// Loads the chart's command collection from the command resources. rebuildItems gives the
 		/// toolbars their default items again, refreshBars hands them the collection.
 		/// </summary>
-		internal static void a(Chart chart, bool rebuildItems, bool refreshBars)
+		internal static void LoadCommands(Chart chart, bool rebuildItems, bool refreshBars)
 		{
 			ICommandCollection commands = chart.Commands;
 			CultureInfo culture = chart.CultureResource;
@@ -57,7 +57,7 @@ namespace ChartFX.WinForms
 		/// <summary>
 		/// Drops the shared command resources, so the next collection reads them again.
 		/// </summary>
-		internal static void a()
+		internal static void ResetCommandResources()
 		{
 			commandResources = null;
 		}
@@ -66,7 +66,7 @@ namespace ChartFX.WinForms
 		/// Gives each gallery of a gallery type a command of its own under the Gallery command. The
 		/// command ids are reserved in the collection, and the gallery numbers are those ids.
 		/// </summary>
-		internal static void a(Chart chart, IGalleryType galleryType)
+		internal static void AddGalleryCommands(Chart chart, IGalleryType galleryType)
 		{
 			if (!chart.ShouldSerializeCommands())
 				return;
@@ -95,7 +95,7 @@ namespace ChartFX.WinForms
 		/// <summary>
 		/// Removes the command of gallery number n, and its place under the Gallery command.
 		/// </summary>
-		internal static void a(Chart chart, int n)
+		internal static void RemoveGalleryCommand(Chart chart, int n)
 		{
 			if (!chart.ShouldSerializeCommands())
 				return;

@@ -105,7 +105,7 @@ using System.Globalization;
           galleries.Remove (key);
       }
       if (chart != null)
-        ChartCommandRenderer.a (chart, key);
+        ChartCommandRenderer.RemoveGalleryCommand (chart, key);
     }
     #endregion
 
@@ -246,11 +246,11 @@ using System.Globalization;
           list.Add (gt);
 
         if (chart != null)
-          ChartCommandRenderer.a (chart, gt);
+          ChartCommandRenderer.AddGalleryCommands (chart, gt);
       }
 
       if (ext != null) {
-        ChartCommandRenderer.a();
+        ChartCommandRenderer.ResetCommandResources();
 
         for (int i = 0; i < extensionTypes.Length; i++) {
           if (!extensionTypes [i].IsInstanceOfType (ext))
@@ -382,7 +382,7 @@ using System.Globalization;
         foreach (object item in MainList) {
           IGalleryType igt = item as IGalleryType;
           if (igt != null)
-            ChartCommandRenderer.a (newChart, igt);
+            ChartCommandRenderer.AddGalleryCommands (newChart, igt);
         }
       }
       else {
@@ -391,7 +391,7 @@ using System.Globalization;
 
         if (chart != null && this.galleries != null) {
           foreach (DictionaryEntry entry in galleries)
-            ChartCommandRenderer.a (chart, (int) entry.Key);
+            ChartCommandRenderer.RemoveGalleryCommand (chart, (int) entry.Key);
           galleries = null;
         }
 
