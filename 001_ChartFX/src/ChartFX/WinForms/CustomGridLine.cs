@@ -74,7 +74,7 @@ namespace ChartFX.WinForms
 
 		#endregion
 
-		void IDataSheetAware.a(DataSheet sheet)
+		void IDataSheetAware.SetDataSheet(DataSheet sheet)
 		{
 			dataSheet=sheet;
 		}
@@ -516,7 +516,7 @@ namespace ChartFX.WinForms
 				// The old text is handed to the data sheet under this object's index before it is
 				// overwritten.
 				if(dataSheet != null)
-					dataSheet.a(objIndex, text);
+					dataSheet.SaveOldText(objIndex, text);
 				text = value;
 				UpdateText();
 			}

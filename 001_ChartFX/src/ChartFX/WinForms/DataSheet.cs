@@ -12,7 +12,7 @@ namespace ChartFX.WinForms
 		readonly Dictionary<int, string> texts = new Dictionary<int, string>();
 
 		/// <summary>Notes the text the object at index had before it changed.</summary>
-		internal void a(int index, string text)
+		internal void SaveOldText(int index, string text)
 		{
 			texts[index] = text;
 		}

@@ -119,7 +119,7 @@ namespace ChartFX.WinForms.Internal
 {
 	public partial interface IDataSheetAware
 	{
-		void a(DataSheet sheet);
+		void SetDataSheet(DataSheet sheet);
 	}
 }
 
