@@ -106,7 +106,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>A copy of the view, not tied to the chart.</summary>
-		internal Attributes3D e()
+		internal Attributes3D CloneView()
 		{
 			Attributes3D copy = (Attributes3D)MemberwiseClone();
 			copy.ambient = null;
@@ -115,7 +115,7 @@ namespace ChartFX.WinForms
 
 		/// <summary>Turns a point about the centre (y up): by AngleY about the vertical axis, then by AngleX about the
 		/// horizontal one.</summary>
-		internal void a(ref Point3D point)
+		internal void Rotate(ref Point3D point)
 		{
 			double ay = AngleMath.ToRad(angleY);
 			double ax = AngleMath.ToRad(angleX);

@@ -122,7 +122,7 @@ namespace ChartFX.WinForms
             {
                 point.x = point.x - this.centerX;
                 point.y = this.centerY - point.y;
-                this.attributes.a(ref point);
+                this.attributes.Rotate(ref point);
                 this.ApplyPerspective(ref point);
                 point.x = point.x + this.centerX;
                 point.y = this.centerY - point.y;
@@ -244,7 +244,7 @@ namespace ChartFX.WinForms
                 result.x = x;
                 result.y = y;
                 result.z = z;
-                this.attributes.a(ref result);
+                this.attributes.Rotate(ref result);
                 this.ApplyPerspective(ref result);
             }
             else

@@ -191,7 +191,7 @@ namespace ChartFX.WinForms
 				{
 					// Detection runs without a shadow and in monochrome, so hit testing does not
 					// see shadow geometry or per-color variants.
-					Attributes3D v3d2 = v3d.e();
+					Attributes3D v3d2 = v3d.CloneView();
 					v3d2.Shadow = Shadow.None;
 					v3d2.Enabled = v3d.Enabled;
 					this.m_engine3D = new Engine3D(v3d2);
