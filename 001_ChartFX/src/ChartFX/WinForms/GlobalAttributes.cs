@@ -641,7 +641,7 @@ namespace ChartFX.WinForms
 				{
 					attributes.SetFlag(AttributesFlags.Horizontal, value);
 					Ambient.ScaleInfo.m_bHorizontal = this.IsHorizontalGallery();
-					this.a( (RepaintFlags)2031679);
+					this.RequestRepaint( (RepaintFlags)2031679);
 				}
 			}
 		}
@@ -662,7 +662,7 @@ namespace ChartFX.WinForms
 				if ( attributes.stacked != value)
 				{
 					SetAttribute( AttributeCode.Stacked, value);
-					this.a( (RepaintFlags)2097184);
+					this.RequestRepaint( (RepaintFlags)2097184);
 				}
 			}
 		}
@@ -708,7 +708,7 @@ namespace ChartFX.WinForms
 			{
 				attributes.SetFlag(AttributesFlags.EachBar, value);
 				Ambient.ReloadLegendBox();
-				this.a( (RepaintFlags)4912);
+				this.RequestRepaint( (RepaintFlags)4912);
 			}
 		}
 
@@ -925,7 +925,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Asks the chart to repaint the parts the change touched.</summary>
-		private void a( RepaintFlags flags)
+		private void RequestRepaint( RepaintFlags flags)
 		{
 			Invalidate( flags);
 		}
