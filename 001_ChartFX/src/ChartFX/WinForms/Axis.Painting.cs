@@ -33,7 +33,7 @@ namespace ChartFX.WinForms
 			}
 			section = FindSectionAt(painter, painter.m_xDetect, painter.m_yDetect);
 			if (section != null)
-				section.m = true;
+				section.hitDetected = true;
 			return AxisPaint.Detected;
 		}
         /// <summary>
@@ -135,7 +135,7 @@ namespace ChartFX.WinForms
 				if (sections != null && painter.m_rcChart.Contains(painter.m_xDetect, painter.m_yDetect)) {
 					section = FindSectionAt(painter, painter.m_xDetect, painter.m_yDetect);
 					if (section != null) {
-						section.m = false;
+						section.hitDetected = false;
 						return AxisPaint.Detected;
 					}
 				}

@@ -396,7 +396,7 @@ namespace ChartFX.WinForms
 							Title.BeginEdit();
 							break;
 						default:
-							base.a(sender, args);
+							base.OnCommonCommand(sender, args);
 							break;
 					}
 					break;

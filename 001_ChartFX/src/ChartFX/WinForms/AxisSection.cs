@@ -21,7 +21,7 @@ namespace ChartFX.WinForms
 		private Axis axis;
 
 		// Set when the last detection pass found this section under the point.
-		internal bool m;
+		internal bool hitDetected;
 
 		public AxisSection()
 		{
@@ -178,7 +178,7 @@ namespace ChartFX.WinForms
 
 		void IUIObject.OnCommandEvent(object sender, CommandsEventArgs e, ref bool refresh)
 		{
-			a(sender, e);
+			OnCommonCommand(sender, e);
 		}
 
 		object IUIObject.GetValue(UIValue value)

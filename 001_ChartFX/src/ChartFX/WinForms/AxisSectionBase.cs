@@ -287,7 +287,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>The context menu commands an axis leaves to its base: the major grid and the text colour.</summary>
-		internal void a(object sender, CommandsEventArgs args)
+		internal void OnCommonCommand(object sender, CommandsEventArgs args)
 		{
 			switch ((CommandId)args.nID)
 			{
