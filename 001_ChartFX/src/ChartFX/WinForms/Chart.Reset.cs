@@ -289,7 +289,7 @@ namespace ChartFX.WinForms
                 IGalleryType hints = value as IGalleryType;
                 if (hints == null)
                     return;
-                gallery = Extensions.d(hints);
+                gallery = Extensions.GetBuiltInGallery(hints);
                 // A zero result means the hints did not map to a built-in gallery, so the
                 // extensions are asked, and they may also supply a 3D index.
                 if (gallery == 0)

@@ -173,7 +173,7 @@ using System.Globalization;
     /// The built-in gallery a gallery object draws; 0 for an object of an extension, which
     /// FindGalleryIndex looks up instead.
     /// </summary>
-    internal Gallery d(IGalleryType galleryType) {
+    internal Gallery GetBuiltInGallery(IGalleryType galleryType) {
       if (galleryType is Galleries.Line) return Gallery.Lines;
       if (galleryType is Galleries.Bar) return Gallery.Bar;
       if (galleryType is Galleries.Area) return Gallery.Area;
