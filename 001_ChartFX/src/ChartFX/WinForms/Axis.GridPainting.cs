@@ -135,7 +135,7 @@ namespace ChartFX.WinForms {
                 double logMin = ValueToLog(breaksZero ? 0d : paintInfo.paintMin + halfOffset);
                 // The scale may change the step and the centred flag. A negative result is clamped
                 // to zero.
-                step = System.Math.Max(cachedScaleData.a(ValueToLog(value), logMin, step, ref centered), 0d);
+                step = System.Math.Max(cachedScaleData.GetTickValue(ValueToLog(value), logMin, step, ref centered), 0d);
 
                 bool showEnds = (styles & AxisStyles.ShowEnds) != 0 || centered;
                 int tickSize = paintInfo.nTick;
@@ -256,7 +256,7 @@ namespace ChartFX.WinForms {
                     bool altLabel, showLabel;
                     // The next step comes from the scale, so it can vary between ticks. The sign
                     // is taken from the scan direction.
-                    double nextStep = direction * System.Math.Max(cachedScaleData.a(value, max, out altLabel, out showLabel, ref labelValue), 0d);
+                    double nextStep = direction * System.Math.Max(cachedScaleData.GetTickPosition(value, max, out altLabel, out showLabel, ref labelValue), 0d);
                     labelValue = labelValue * labelMultiplier / this.minimumSpacing;
 
                     // Axis section

@@ -170,7 +170,7 @@ namespace ChartFX.WinForms {
 
       CacheScaleData(Ambient.ScaleInfo);
 
-      cachedScaleData.a(ref minValue, ref dataMax);
+      cachedScaleData.AdjustRange(ref minValue, ref dataMax);
 
       if (inv)
         ChartUtilities.Exchange(ref minValue, ref dataMax);

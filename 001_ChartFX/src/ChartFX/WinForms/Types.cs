@@ -626,10 +626,10 @@ namespace ChartFX.WinForms
     public partial interface IScaleCalculator
     {
         bool HasValues();
-        void a(ref double min, ref double max);
+        void AdjustRange(ref double min, ref double max);
         void AdjustStep(double range, ref double step, ref double minorStep);
-        double a(double value, double offset, double step, ref bool isLabel);
-        double a(double value, double offset, out bool fromData, out bool showLabel, ref double previous);
+        double GetTickValue(double value, double offset, double step, ref bool isLabel);
+        double GetTickPosition(double value, double offset, out bool fromData, out bool showLabel, ref double previous);
         double GetStep(double value, double offset, double step, ref bool isLabel);
         double GetStep(double value, double offset, out bool fromData, out bool showLabel, ref double previous);
         string FormatValue(double value, ValueFormat format);
