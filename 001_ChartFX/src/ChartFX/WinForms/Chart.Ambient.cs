@@ -373,7 +373,7 @@ namespace ChartFX.WinForms
 		void IDataAmbient.ChangeDataSourceAtDesignTime()
 		{
 			DataSourceSettings.Fields.Clear();
-			ApplyChangeFlags(ChartDefaults.g | ChartDefaults.h);
+			ApplyChangeFlags(ChartDefaults.SeriesAttributes | ChartDefaults.Labels);
 		}
 
 		#endregion

@@ -32,9 +32,9 @@ namespace ChartFX.WinForms
             // method.
             if (frame != null)
                 frame.IgnoreLayout++;
-            if ((flags & ChartDefaults.a) != 0)
+            if ((flags & ChartDefaults.DataValues) != 0)
                 dataStore = activeDataValues = new DataValues(this);
-            if ((flags & ChartDefaults.g) != 0)
+            if ((flags & ChartDefaults.SeriesAttributes) != 0)
             {
                 if (seriesAttributes != null)
                 {
@@ -44,53 +44,53 @@ namespace ChartFX.WinForms
                 }
                 // Clearing series attributes always drops point attributes too, so the o step
                 // below runs even when the caller did not ask for it.
-                flags |= ChartDefaults.o;
+                flags |= ChartDefaults.PointAttributes;
                 if (globalAttributes != null)
                     globalAttributes.MultiMask = Internal.MultiFlag.None;
             }
-            if ((flags & ChartDefaults.o) != 0 && pointAttributes != null)
+            if ((flags & ChartDefaults.PointAttributes) != 0 && pointAttributes != null)
             {
                 ((IDisposable)pointAttributes).Dispose();
                 pointAttributes.Clear();
                 pointAttributes = null;
             }
-            if ((flags & ChartDefaults.d) != 0 && conditionalAttributes != null)
+            if ((flags & ChartDefaults.ConditionalAttributes) != 0 && conditionalAttributes != null)
             {
                 ((IDisposable)conditionalAttributes).Dispose();
                 conditionalAttributes.Clear();
                 conditionalAttributes = null;
             }
-            if ((flags & ChartDefaults.e) != 0)
+            if ((flags & ChartDefaults.Panes) != 0)
             {
                 panes.Clear();
                 xAxes.Clear();
             }
-            if ((flags & (ChartDefaults.b | ChartDefaults.c)) != 0)
+            if ((flags & (ChartDefaults.AxisSections | ChartDefaults.CustomGridLines)) != 0)
             {
                 foreach (Axis axis in GetAllAxes(true))
                 {
-                    if ((flags & ChartDefaults.b) != 0)
+                    if ((flags & ChartDefaults.AxisSections) != 0)
                         axis.DisposeSections();
-                    if ((flags & ChartDefaults.c) != 0)
+                    if ((flags & ChartDefaults.CustomGridLines) != 0)
                         axis.DisposeCustomGridLines();
                 }
             }
-            if ((flags & ChartDefaults.i) != 0 && titleCollection != null)
+            if ((flags & ChartDefaults.Titles) != 0 && titleCollection != null)
             {
                 ((IDisposable)titleCollection).Dispose();
                 titleCollection.Clear();
                 titleCollection = null;
             }
-            if ((flags & ChartDefaults.h) != 0)
+            if ((flags & ChartDefaults.Labels) != 0)
             {
                 if (seriesAttributes != null)
                     seriesAttributes.ClearText();
                 // Section and custom grid-line disposal share one pass over every axis, so a
-                // single enumeration serves both the b and c flags.
+                // single enumeration serves both the AxisSections and CustomGridLines flags.
                 foreach (Axis axis in GetAllAxes(true))
                     axis.ClearLabelCollections();
             }
-            if (extensions != null && (flags & ChartDefaults.l) != 0)
+            if (extensions != null && (flags & ChartDefaults.Extensions) != 0)
             {
                 if (disposing)
                 {
@@ -112,7 +112,7 @@ namespace ChartFX.WinForms
                     extensions.ClearLists(true);
                 extensions = null;
             }
-            if ((flags & ChartDefaults.k) != 0)
+            if ((flags & ChartDefaults.DockableBars) != 0)
             {
                 toolBar = bottomToolBar = null;
                 grid = null;
@@ -124,7 +124,7 @@ namespace ChartFX.WinForms
                 // whether the chart is being torn down or reset.
                 SetDrawSurfaceVisible(disposing);
             }
-            if ((flags & ChartDefaults.p) != 0)
+            if ((flags & ChartDefaults.Adornments) != 0)
             {
                 if (disposing)
                 {
@@ -141,7 +141,7 @@ namespace ChartFX.WinForms
                     ApplyDefaultBackground();
                 }
             }
-            if ((flags & ChartDefaults.m) != 0)
+            if ((flags & ChartDefaults.Commands) != 0)
             {
                 if (commands != null)
                 {
@@ -161,7 +161,7 @@ namespace ChartFX.WinForms
                         ((IToolBar)bottomToolBar).Commands = commands;
                 }
             }
-            if ((flags & ChartDefaults.q) != 0)
+            if ((flags & ChartDefaults.DataSource) != 0)
             {
                 if (disposing)
                     ChartUtilities.TryDispose(dataSourceConfig);

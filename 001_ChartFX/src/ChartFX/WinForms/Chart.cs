@@ -235,7 +235,7 @@ namespace ChartFX.WinForms
 				((IDisposable)adornment).Dispose ();
 				adornment = null;
 			}
-			ApplyChangeFlags (ChartDefaults.r);
+			ApplyChangeFlags (ChartDefaults.All);
 			if (chartLayout.m_engine3D != null)
 			{
 				((IDisposable)chartLayout.m_engine3D).Dispose ();
