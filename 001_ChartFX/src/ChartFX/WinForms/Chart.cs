@@ -242,12 +242,12 @@ namespace ChartFX.WinForms
 			}
 			((IDisposable)xAxes).Dispose ();
 			((IDisposable)panes).Dispose ();
-			ChartUtilities.TryDispose ((object)toolBar);
-			ChartUtilities.TryDispose ((object)bottomToolBar);
-			ChartUtilities.TryDispose ((object)legendPanel);
-			ChartUtilities.TryDispose ((object)grid);
-			ChartUtilities.TryDispose ((object)highlightAttributes);
-			ChartUtilities.TryDispose ((object)printer);
+			ChartUtilities.TryDispose (toolBar);
+			ChartUtilities.TryDispose (bottomToolBar);
+			ChartUtilities.TryDispose (legendPanel);
+			ChartUtilities.TryDispose (grid);
+			ChartUtilities.TryDispose (highlightAttributes);
+			ChartUtilities.TryDispose (printer);
 		}
 
 		[EditorBrowsable (EditorBrowsableState.Never)]
@@ -504,7 +504,7 @@ namespace ChartFX.WinForms
 			// disposed here.
 			if (gx == null)
 			{
-				gx = ChartUtilities.CreateGraphics ((object)this);
+				gx = ChartUtilities.CreateGraphics (this);
 				disposeGraphics = true;
 			}
 			// Pending-update bits select the steps. The full layout pass runs before the
