@@ -290,9 +290,9 @@ namespace ChartFX.WinForms
                 if (hints == null)
                     return;
                 gallery = Extensions.GetBuiltInGallery(hints);
-                // A zero result means the hints did not map to a built-in gallery, so the
+                // A None result means the hints did not map to a built-in gallery, so the
                 // extensions are asked, and they may also supply a 3D index.
-                if (gallery == 0)
+                if (gallery == Gallery.None)
                     gallery = (Gallery)extensions.FindGalleryIndex(hints, out index3D);
                 // Change warnings are switched off only around the activation, so they are not
                 // raised while the gallery is being applied from these attributes.

@@ -170,7 +170,7 @@ using System.Globalization;
     }
 
     /// <summary>
-    /// The built-in gallery a gallery object draws; 0 for an object of an extension, which
+    /// The built-in gallery a gallery object draws; None for an object of an extension, which
     /// FindGalleryIndex looks up instead.
     /// </summary>
     internal Gallery GetBuiltInGallery(IGalleryType galleryType) {
@@ -186,7 +186,7 @@ using System.Globalization;
       if (galleryType is Galleries.Radar) return Gallery.Radar;
       if (galleryType is Galleries.Pyramid) return Gallery.Pyramid;
       if (galleryType is Galleries.Bubble) return Gallery.Bubble;
-      return (Gallery)0;
+      return Gallery.None;
     }
 
     internal int FindGalleryIndex(IGalleryType galleryType, out int index) {
