@@ -96,7 +96,7 @@ namespace ChartFX.WinForms {
             }
             // A visible standard legend already names the series, so depth labels are dropped
             // unless the gallery draws its own legend.
-            if ((uk.typeProp & GalleryProp.CustomLegend) == 0 && LegendVisible) {
+            if ((m_attributesGlobal.typeProp & GalleryProp.CustomLegend) == 0 && LegendVisible) {
                 return null;
             }
             if (ud.HasMultiMask()) {
@@ -323,7 +323,7 @@ namespace ChartFX.WinForms {
                 // Borders are drawn at least 3 pixels wide during detection so thin outlines
                 // remain easy to hit; everything is black so it always differs from the white
                 // reset pixel.
-                m_penBorder = ChartUtilities.CreatePen(Color.Black, Math.Max(3, (int)uk.border.width));
+                m_penBorder = ChartUtilities.CreatePen(Color.Black, Math.Max(3, (int)m_attributesGlobal.border.width));
                 m_brushFill = Brushes.Black;
                 m_penMarker = Pens.Black;
                 m_penMarkerLeft = Pens.Black;

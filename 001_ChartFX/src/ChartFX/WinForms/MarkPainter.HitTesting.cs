@@ -39,7 +39,7 @@ namespace ChartFX.WinForms
 				{
 					// When every series is visible, each cell holds a fixed number of required
 					// series, so the cell number maps straight to a series index.
-					m_currentSeries=_volume*ul.GetReqSeries();
+					m_currentSeries=_volume*m_attributesDetect.GetReqSeries();
 				}
 				else
 				{
@@ -70,7 +70,7 @@ namespace ChartFX.WinForms
 				if(m_currentSeries>=seriesCount)
 					return null;
 
-				this.LayoutClusterRect(_2DCount,_volume,(int)ul.volume);
+				this.LayoutClusterRect(_2DCount,_volume,(int)m_attributesDetect.volume);
 			}
 			else
 			{
@@ -83,8 +83,8 @@ namespace ChartFX.WinForms
 			this.LoadSeriesAttributes(m_currentSeries);
 			this.SetupPointLabels(true);
 			
-			int h_galleryIndex=ul.galleryIndex;
-			IGalleryType h_gallery=ul.galleryType;
+			int h_galleryIndex=m_attributesDetect.galleryIndex;
+			IGalleryType h_gallery=m_attributesDetect.galleryType;
 			bool h_isGallery=false;
 			IGalleryTypeHitTest h_hitTestGallery
 				=h_gallery as IGalleryTypeHitTest;
@@ -115,7 +115,7 @@ namespace ChartFX.WinForms
 			}
 
 			if(h_isGallery && null==h_hitObject)
-				h_hitObject=new PointHitElement(this.ud,m_currentSeries,m_currentPoint,(m_flags&ChartFX.WinForms.Internal.PaintMarkFlags.InBetween)==0,this.ux);
+				h_hitObject=new PointHitElement(this.ud,m_currentSeries,m_currentPoint,(m_flags&ChartFX.WinForms.Internal.PaintMarkFlags.InBetween)==0,this.m_ignoreSeriesHit);
 
 			return h_hitObject;
 		}
@@ -191,7 +191,7 @@ namespace ChartFX.WinForms
 
 			// Stacked data keeps scanning so that the topmost matching series wins rather than the
 			// first one found.
-			this.va=uk.stacked!=Stacked.No || m_scaleInfo.m_multiStacked;
+			this.m_stackedHit=m_attributesGlobal.stacked!=Stacked.No || m_scaleInfo.m_multiStacked;
 
 			int series=-1,point=-1;
 			bool lastInside=false,inside=false;
@@ -257,7 +257,7 @@ namespace ChartFX.WinForms
 
 					if(this.m_bHitMarker || DetectCheck())
 					{
-						if(!this.va)
+						if(!this.m_stackedHit)
 						{
 							series=m_currentSeriesAttributes;
 							point=m_currentPoint;
@@ -287,7 +287,7 @@ namespace ChartFX.WinForms
 			if(series<0 || point<0)
 				return this.FindAxisOrPaneObject(detectSeries,x,y,true);
 
-			if(this.va)
+			if(this.m_stackedHit)
 				inside=lastInside;
 
 			m_attributesThis.galleryType.Reset();
@@ -302,7 +302,7 @@ namespace ChartFX.WinForms
 					point=m_currentPoint-1;
 			}
 
-			PointHitElement hitElement=new PointHitElement(this.ud,series,point,inside,this.ux);
+			PointHitElement hitElement=new PointHitElement(this.ud,series,point,inside,this.m_ignoreSeriesHit);
 			Rectangle rc=System.Drawing.Rectangle.Empty;
 
 			if(inside)

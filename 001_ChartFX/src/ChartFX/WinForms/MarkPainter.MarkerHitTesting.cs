@@ -19,7 +19,7 @@ namespace ChartFX.WinForms
 		{
 			ChartFX.WinForms.Internal.RECT rectCalc = default(ChartFX.WinForms.Internal.RECT);
 			int nAdj = m_scaleInfo.m_xyDist;
-			if (!uu)
+			if (!m_linearAxisX)
 				nAdj = m_axisX.GetDistance(nAdj, m_currentPoint);
 
 			bool bConnected = (m_dwTypeProp & ChartFX.WinForms.Internal.GalleryProp.Connected) != 0;

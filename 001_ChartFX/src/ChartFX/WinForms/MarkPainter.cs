@@ -66,15 +66,15 @@ namespace ChartFX.WinForms
 				{
 					IHighlightResolver resolver = this.m_highlightManager.Resolver;
 
-					this.uw = new SeriesPointInfo();
-					if (resolver.CanHighlight(HighlightType.Series, this.uw)!=Highlightable.No)
+					this.m_highlightProbe = new SeriesPointInfo();
+					if (resolver.CanHighlight(HighlightType.Series, this.m_highlightProbe)!=Highlightable.No)
 					{
 						this.m_flags |= PaintMarkFlags.HighlightSeries;
-						this.m_highlightedSeries = this.uw.Series;
+						this.m_highlightedSeries = this.m_highlightProbe.Series;
 					}
-					if (resolver.CanHighlight(HighlightType.Point, this.uw)!=Highlightable.No)
+					if (resolver.CanHighlight(HighlightType.Point, this.m_highlightProbe)!=Highlightable.No)
 						this.m_flags |= PaintMarkFlags.HighlightPoint;
-					if (resolver.CanHighlight(HighlightType.SeriesPoint, this.uw)!=Highlightable.No)
+					if (resolver.CanHighlight(HighlightType.SeriesPoint, this.m_highlightProbe)!=Highlightable.No)
 						this.m_flags |= PaintMarkFlags.HighlightMarker;
 				}
 				else
@@ -88,34 +88,34 @@ namespace ChartFX.WinForms
 			if (this.m_nValidated > 1)
 				return;
 
-			// uk is a clone, so the gallery, 3D and cluster adjustments below change only this
+			// m_attributesGlobal is a clone, so the gallery, 3D and cluster adjustments below change only this
 			// paint's attributes and never the control's global ones.
-			this.uk = this.uc.GlobalAttributes.Clone();
-			this.ul = this.m_attributesThis = this.uk;
+			this.m_attributesGlobal = this.uc.GlobalAttributes.Clone();
+			this.m_attributesDetect = this.m_attributesThis = this.m_attributesGlobal;
 
 			this.m_attributesThis.markerSize = (short)this.m_scaleInfo.LogicalToPhysical(this.m_attributesThis.markerSize);
-			this.m_attributesThis.pointLabels.textColor = this.ResolveColor(PointLabelTextColor, this.uk.pointLabels.textColor);
+			this.m_attributesThis.pointLabels.textColor = this.ResolveColor(PointLabelTextColor, this.m_attributesGlobal.pointLabels.textColor);
 
 			this.m_nDepthVal = this.ud.View3D.Depth;
 			this.m_rotatedView = this.ud.View3D.Rotated;
 			this.m_dwTypeExVal = this.ud.ExtraStyle;
-			this.uh = this.uc.GlobalAttributes.multiMask;
-			this.m_dwMultiMask = this.uh;
-			this.ApplyGalleryProp(this.uk.typeProp);
-			// Panes are used only when they carry settings and the gallery has axes; ug gets one
+			this.m_globalMultiMask = this.uc.GlobalAttributes.multiMask;
+			this.m_dwMultiMask = this.m_globalMultiMask;
+			this.ApplyGalleryProp(this.m_attributesGlobal.typeProp);
+			// Panes are used only when they carry settings and the gallery has axes; m_paneLayoutSlots gets one
 			// layout slot per pane.
 			if (this.ud.ShouldSerializePanes() && (this.m_dwTypeProp & GalleryProp.Axis) != 0)
-				this.uf = this.ud.Panes;
+				this.m_panes = this.ud.Panes;
 			else
-				this.uf = null;
-			if (this.uf != null)
-				this.ug = new PaneLayout[this.uf.Count];
+				this.m_panes = null;
+			if (this.m_panes != null)
+				this.m_paneLayoutSlots = new PaneLayout[this.m_panes.Count];
 
 			if ((this.m_dwTypeProp & GalleryProp.Horz) == 0)
-				this.uk.flags &= ~HorizontalFlag;
+				this.m_attributesGlobal.flags &= ~HorizontalFlag;
 
 			if ((this.m_dwTypeProp & GalleryProp.No3D) != 0)
-				this.uk.flags &= ~DepthFlag;
+				this.m_attributesGlobal.flags &= ~DepthFlag;
 
 			Attributes3D v3d = this.ud.View3D;
 			// Galleries that forbid a 3D view get a fresh engine, and the rotated flag is cleared
@@ -135,16 +135,16 @@ namespace ChartFX.WinForms
 			// multi-gallery charts, only when the gallery has no axes.
 			if (!this.IsFlag(AttributesFlags.Show3D) && (this.m_dwTypeProp & GalleryProp.Axis) != 0)
 			{
-				this.uk.flags &= ~ClusterFlag;
+				this.m_attributesGlobal.flags &= ~ClusterFlag;
 			}
 			else if ((this.m_dwTypeProp & GalleryProp.NoCluster) != 0)
 			{
-				this.uk.flags &= ~ClusterFlag;
+				this.m_attributesGlobal.flags &= ~ClusterFlag;
 			}
 			else if ((this.m_dwTypeProp & GalleryProp.MustCluster) != 0)
 			{
-				if ((!bGalleryMulti || (this.m_dwTypeProp & GalleryProp.Axis) == 0) && this.uk.stacked == Stacked.No && !this.m_scaleInfo.m_multiStacked)
-					this.uk.flags |= AttributesFlags.Cluster;
+				if ((!bGalleryMulti || (this.m_dwTypeProp & GalleryProp.Axis) == 0) && this.m_attributesGlobal.stacked == Stacked.No && !this.m_scaleInfo.m_multiStacked)
+					this.m_attributesGlobal.flags |= AttributesFlags.Cluster;
 			}
 
 			// In a single-gallery chart, the gallery's own properties decide stacking and forced
@@ -152,14 +152,14 @@ namespace ChartFX.WinForms
 			if (!bGalleryMulti)
 			{
 				if ((this.m_dwTypeProp & GalleryProp.Stacked) == 0)
-					this.uk.stacked = Stacked.No;
+					this.m_attributesGlobal.stacked = Stacked.No;
 
 				if ((m_dwTypeProp & GalleryProp.AlwaysHorz) != 0)
-					this.uk.flags |= AttributesFlags.Horizontal;
+					this.m_attributesGlobal.flags |= AttributesFlags.Horizontal;
 
 				// Contour charts are drawn as a view from straight above: X angle 90, no Y angle,
 				// no perspective, always rotated, clustered and in 3D.
-				if (this.uk.gallery == Gallery.Contour)
+				if (this.m_attributesGlobal.gallery == Gallery.Contour)
 				{
 					v3d = new Attributes3D(null);
 					v3d.Enabled = true;
@@ -168,18 +168,18 @@ namespace ChartFX.WinForms
 					v3d.Perspective = 0;
 					v3d.Rotated = this.m_rotatedView = true;
 					this.m_engine3D = new Engine3D(v3d);
-					this.uk.flags |= AttributesFlags.Show3D | AttributesFlags.Cluster;
+					this.m_attributesGlobal.flags |= AttributesFlags.Show3D | AttributesFlags.Cluster;
 					// The depth is derived from the control's aspect ratio; the height check
 					// avoids scaling by a zero height.
 					if (this.m_scaleInfo.m_rcControl.Height != 0)
 						this.m_nDepthVal = ChartUtilities.Prorate(100, this.m_scaleInfo.m_rcControl.Width, this.m_scaleInfo.m_rcControl.Height);
-					this.uj = true;
+					this.m_contourView = true;
 				}
 			}
 
 			// Without Show3D the engine is reset to the default flat view; this overrides any
 			// rotated or contour engine set up above.
-			if ((this.uk.flags & AttributesFlags.Show3D) == 0)
+			if ((this.m_attributesGlobal.flags & AttributesFlags.Show3D) == 0)
 			{
 				this.m_rotatedView = false;
 				this.m_engine3D = Engine3D.CreateDefault();
@@ -204,10 +204,10 @@ namespace ChartFX.WinForms
 				this.UpdateEngineView();
 
 			this.m_axesStyle = crtControl.AxesStyle;
-			this.m_axisX = this.uk.axisX;
-			this.m_axisY = this.uk.axisY;
-			this.uu = (this.m_axisX.Flags & AxisFlags.NonLinear) == 0;
-			this.uv = (this.m_axisX.Flags & AxisFlags.PointAttr) != 0;
+			this.m_axisX = this.m_attributesGlobal.axisX;
+			this.m_axisY = this.m_attributesGlobal.axisY;
+			this.m_linearAxisX = (this.m_axisX.Flags & AxisFlags.NonLinear) == 0;
+			this.m_pointAttrAxisX = (this.m_axisX.Flags & AxisFlags.PointAttr) != 0;
 		}
 		
 		/// <summary>
@@ -354,10 +354,10 @@ namespace ChartFX.WinForms
 			Rectangle[] pra = this.m_scaleInfo.GetMarginsArray();
 			if (bAxisGallery && !IsStyle(ChartStyles.OnlyChart))
 			{
-				this.ud.Panes.PaintPanes(this, this.ud.PlotAreaBackground, !this.uj);
+				this.ud.Panes.PaintPanes(this, this.ud.PlotAreaBackground, !this.m_contourView);
 				this.ud.AxesX.UpdateScale(this);
 
-				AxisPaint apPanes = this.uj ? AxisPaintPlain : AxisPaintDefault;
+				AxisPaint apPanes = this.m_contourView ? AxisPaintPlain : AxisPaintDefault;
 				AxisPaint apAxes = AxisPaint.Axis | AxisPaint.Grid | AxisPaint.Labels | AxisPaint.Title | AxisPaint.CustomGrid | AxisPaint.Before;
 				// Without the frame part, panes skip the part under mask B and axes paint in full.
 				// Without the content part, both skip mask A, draw no border, and axes also drop
@@ -404,7 +404,7 @@ namespace ChartFX.WinForms
 					Rectangle[] pra = this.m_scaleInfo.GetMarginsArray();
 					this.ud.AxesX.CollectPaint(this, pra, before);
 					// Contour charts repaint no pane parts in the after pass.
-					this.ud.Panes.ResolveAxisPaint(this, pra, this.uj ? AxisPaint.None : before);
+					this.ud.Panes.ResolveAxisPaint(this, pra, this.m_contourView ? AxisPaint.None : before);
 				}
 				this.DrawRealTimeMarkers();
 			}

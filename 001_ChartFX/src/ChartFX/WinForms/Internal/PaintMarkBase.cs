@@ -175,24 +175,24 @@ namespace ChartFX.WinForms.Internal
 		// Set up by the painter from the chart it paints.
 		internal Chart uc;
 		internal Chart ud;
-		internal PaneCollection uf;
-		internal PaneLayout[] ug;
-		internal MultiFlag uh;
-		internal AttributesBase uk;
-		internal AttributesBase ul;
-		internal SeriesPointInfo uw;
-		internal bool uj;
-		internal bool uu;
-		internal bool uv;
-		internal bool ux;
-		internal bool va;
+		internal PaneCollection m_panes;
+		internal PaneLayout[] m_paneLayoutSlots;
+		internal MultiFlag m_globalMultiMask;
+		internal AttributesBase m_attributesGlobal;
+		internal AttributesBase m_attributesDetect;
+		internal SeriesPointInfo m_highlightProbe;
+		internal bool m_contourView;
+		internal bool m_linearAxisX;
+		internal bool m_pointAttrAxisX;
+		internal bool m_ignoreSeriesHit;
+		internal bool m_stackedHit;
 		// The watermark image, loaded once for every chart (MarkPainter.DrawVersionInfo).
 		internal static Image uz;
 
 		/// <summary>The chart's global attributes as this pass uses them.</summary>
 		internal AttributesBase AttributesGlobal
 		{
-			get { return uk; }
+			get { return m_attributesGlobal; }
 		}
 
 		internal bool IsFlag(AttributesFlags flag)
