@@ -58,7 +58,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
             chkShowAll.Checked = False
             chkSelectAll.Checked = False
             pclsDataExtractExportTemptPack.gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, _
-                                                            "15000", "300, 400, 500, 600") 'cle769
+                                                            "15000", "300, 400, 500, 600")
             ' Initialising fills the text boxes and grid, which raises change events that mark the
             ' form dirty. The flag must be reset after that, not before.
             mblnDirty = Modified.No
@@ -131,7 +131,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
                         chkShowAll.Checked = False
                         chkSelectAll.Checked = False
                         .gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, _
-                                         "15000", "300, 400, 500, 600") 'cle769
+                                         "15000", "300, 400, 500, 600")
                         mblnDirty = clsData.Modified.NoData
                         iDeleteDirty = 0
                         txtCode.Focus()
@@ -145,8 +145,8 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
     Private Sub tlbBsForm_ToolBarbtnSaveNClose_Click() Handles tlbBsForm.ToolBarbtnSaveNClose_Click
         With pclsDataExtractExportTemptPack
             If .gf_ValidateUserSecurities(True) Then
-                If .gf_Validate(objErrorProvider, txtCode, txtDesc, sFinCode, dgvSetup, "15000") Then 'cle769
-                    If .gf_SaveRecord(sFinCode, txtCode, txtDesc, dgvSetup, Me.Name, "15000") Then 'cle769
+                If .gf_Validate(objErrorProvider, txtCode, txtDesc, sFinCode, dgvSetup, "15000") Then
+                    If .gf_SaveRecord(sFinCode, txtCode, txtDesc, dgvSetup, Me.Name, "15000") Then
                         ' The flag is cleared before Close, and only after a successful save.
                         mblnDirty = clsData.Modified.NoData
                         Me.Close()
@@ -159,8 +159,8 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
     Private Sub tlbBsForm_ToolBarbtnSaveNNew_Click() Handles tlbBsForm.ToolBarbtnSaveNNew_Click
         With pclsDataExtractExportTemptPack
             If .gf_ValidateUserSecurities(True) Then
-                If .gf_Validate(objErrorProvider, txtCode, txtDesc, sFinCode, dgvSetup, "15000") Then 'cle769
-                    If .gf_SaveRecord(sFinCode, txtCode, txtDesc, dgvSetup, Me.Name, "15000") Then 'cle769
+                If .gf_Validate(objErrorProvider, txtCode, txtDesc, sFinCode, dgvSetup, "15000") Then
+                    If .gf_SaveRecord(sFinCode, txtCode, txtDesc, dgvSetup, Me.Name, "15000") Then
                         bIsLoadForm = True
                         .gf_ClearForm(Me)
                         sFinCode = ""
@@ -168,7 +168,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
                         chkShowAll.Checked = False
                         chkSelectAll.Checked = False
                         .gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, _
-                                         "15000", "300, 400, 500, 600") 'cle769
+                                         "15000", "300, 400, 500, 600")
                         txtCode.Focus()
                         mblnDirty = clsData.Modified.NoData
                         bIsLoadForm = False
@@ -198,15 +198,15 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
             ' pass. Any other answer moves without saving.
             If clsData.gf_NavigateRecord(mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 If .gf_ValidateUserSecurities(True) Then
-                    If .gf_Validate(objErrorProvider, txtCode, txtDesc, sFinCode, dgvSetup, "15000") Then 'cle769
-                        If .gf_SaveRecord(sFinCode, txtCode, txtDesc, dgvSetup, Me.Name, "15000") Then 'cle769
+                    If .gf_Validate(objErrorProvider, txtCode, txtDesc, sFinCode, dgvSetup, "15000") Then
+                        If .gf_SaveRecord(sFinCode, txtCode, txtDesc, dgvSetup, Me.Name, "15000") Then
                             bIsLoadForm = True
                             .gf_ClearForm(Me)
                             sFinCode = ""
                             chkShowAll.Checked = False
                             chkSelectAll.Checked = False
                             .gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, _
-                                             "15000", "300, 400, 500, 600") 'cle769
+                                             "15000", "300, 400, 500, 600")
                             bIsLoadForm = False
                             ' iCurRow is kept through the reinitialise, so the step is taken from
                             ' the same index in the refreshed summary.
@@ -226,15 +226,15 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
         With pclsDataExtractExportTemptPack
             If clsData.gf_NavigateRecord(mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 If .gf_ValidateUserSecurities(True) Then
-                    If .gf_Validate(objErrorProvider, txtCode, txtDesc, sFinCode, dgvSetup, "15000") Then 'cle769
-                        If .gf_SaveRecord(sFinCode, txtCode, txtDesc, dgvSetup, Me.Name, "15000") Then 'cle769
+                    If .gf_Validate(objErrorProvider, txtCode, txtDesc, sFinCode, dgvSetup, "15000") Then
+                        If .gf_SaveRecord(sFinCode, txtCode, txtDesc, dgvSetup, Me.Name, "15000") Then
                             bIsLoadForm = True
                             sFinCode = ""
                             .gf_ClearForm(Me)
                             chkShowAll.Checked = False
                             chkSelectAll.Checked = False
                             .gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, _
-                                             "15000", "300, 400, 500, 600") 'cle769
+                                             "15000", "300, 400, 500, 600")
                             bIsLoadForm = False
                             NavigateUp()
                         End If
@@ -308,7 +308,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
                 chkShowAll.Checked = False
                 chkSelectAll.Checked = False
                 .gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, _
-                                  "15000", "300, 400, 500, 600") 'cle769
+                                  "15000", "300, 400, 500, 600")
             End With
             bIsLoadForm = False
             objErrorProvider.Clear()
@@ -341,7 +341,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
                     chkShowAll.Checked = False
                     chkSelectAll.Checked = False
                     .gf_IntializeForm(dgvSummary, dgvSetup, sFinCode, chkShowAll, _
-                                      "15000", "300, 400, 500, 600") 'cle769
+                                      "15000", "300, 400, 500, 600")
                 End With
                 objErrorProvider.Clear()
                 mblnDirty = clsData.Modified.NoData
