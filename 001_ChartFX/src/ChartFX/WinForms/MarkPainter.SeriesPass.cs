@@ -458,10 +458,10 @@ namespace ChartFX.WinForms
 	/// <returns>Returns true when the state is not normal.</returns>
 	public override bool DimOrHighlight(int nSeries, int nPoint, bool inBetween)
 	{
-		HighlightState hs;
-		hs = GetHighlightState(nSeries, nPoint, inBetween);
-		ApplyHighlight(hs);
-		return hs != HighlightState.Normal;
+		HighlightState state;
+		state = GetHighlightState(nSeries, nPoint, inBetween);
+		ApplyHighlight(state);
+		return state != HighlightState.Normal;
 	}
 
 	/// <summary>
@@ -473,7 +473,7 @@ namespace ChartFX.WinForms
 	/// <returns>Returns the highlight state reported by the highlight manager.</returns>
 	private HighlightState GetHighlightState(int nSeries, int nPoint, bool inBetween)
 	{
-		HighlightType ht;
+		HighlightType highlightType;
 
 		// Negative series values are special codes: -3 means always normal, -2 means always
 		// highlighted, and -1 means the point across all series.
@@ -484,13 +484,13 @@ namespace ChartFX.WinForms
 			case -2:
 				return HighlightState.Highlighted;
 			case -1:
-				ht = HighlightType.Point;
+				highlightType = HighlightType.Point;
 				m_oInfo.Point = nPoint;
 				break;
 			default:
 				if (nPoint >= 0)
 				{
-					ht = HighlightType.SeriesPoint;
+					highlightType = HighlightType.SeriesPoint;
 					m_oInfo.Series = nSeries;
 					m_oInfo.Point = nPoint;
 					m_oInfo.InBetween = inBetween;
@@ -498,13 +498,13 @@ namespace ChartFX.WinForms
 				}
 				else
 				{
-					ht = HighlightType.Series;
+					highlightType = HighlightType.Series;
 					m_oInfo.Series = nSeries;
 					break;
 				}
 		}
 
-		return m_highlightManager.GetState(ht, m_oInfo);
+		return m_highlightManager.GetState(highlightType, m_oInfo);
 	}
 
 	/// <summary>
