@@ -423,19 +423,19 @@ namespace ChartFX.WinForms.Internal.UI
 
         private void GetGalleryProperties()
         {
-            IGalleryType igt;
-            IGalleryTypeEx igt2;
-            int ig;
+            IGalleryType galleryType;
+            IGalleryTypeEx galleryTypeEx;
+            int galleryIndex;
             if ((int) gallery <= 20)
             {
-                chart.AllSeries.GetGalleryTypes(gallery, out igt, out igt2);
-                ig = (int) gallery;
+                chart.AllSeries.GetGalleryTypes(gallery, out galleryType, out galleryTypeEx);
+                galleryIndex = (int) gallery;
             }
             else
             {
-                igt = chart.Extensions.FindGalleryType((int) gallery, out ig);
+                galleryType = chart.Extensions.FindGalleryType((int) gallery, out galleryIndex);
             }
-            properties = igt.GetProperties(ig);
+            properties = galleryType.GetProperties(galleryIndex);
         }
         private void ApplyPropertyStatus()
         {
