@@ -65,7 +65,7 @@ namespace ChartFX.WinForms
 		/// Grows bounds to the largest label extent on each side, so the result is a union of
 		/// maxima and never shrinks a value the caller passed in.
 		/// </summary>
-		internal void	MeasureItems(ScaleInfoBase si,Axis axis,RepaintFlags r,ref Rectangle bounds,IGraphicsEx gr)
+		internal void	MeasureItems(ScaleInfoBase si,Axis axis,RepaintFlags requestedFlags,ref Rectangle bounds,IGraphicsEx gr)
 		{
 			foreach (CustomGridLine cl in this)
 			{
@@ -77,7 +77,7 @@ namespace ChartFX.WinForms
 				}
 				RepaintFlags flags=cl.GetRepaintFlags(si,axis);
 				// Only lines whose repaint flags overlap the requested flags are measured.
-				if ((r&flags)!=0)
+				if ((requestedFlags&flags)!=0)
 				{
 					Rectangle extent=new Rectangle(0,0,0,0);
                     SizeF s = gr.MeasureString(cl.GetLabelText(axis), cl.Font);
@@ -247,28 +247,28 @@ namespace ChartFX.WinForms
 			return true;
 		}
 		/// <summary>
-		/// Sets up an iteration over indexes 0..Count-1, or Count-1..0 when r is set, then steps
-		/// one back so the first NextItem lands on the first index. With Count 3 and r false,
+		/// Sets up an iteration over indexes 0..Count-1, or Count-1..0 when inverted is set, then steps
+		/// one back so the first NextItem lands on the first index. With Count 3 and inverted false,
 		/// current starts at -1 and ends at 2.
 		/// </summary>
-		void ILegendItemCollection.BeforeLoop(PaintMarkBase pmb,bool r,bool r_this,ref bool showPoints)
+		void ILegendItemCollection.BeforeLoop(PaintMarkBase pmb,bool inverted,bool flipWithLayout,ref bool showPoints)
 		{
 			pmb.m_firstSeries=0;
 			pmb.m_lastSeries=Count-1;
-			if (r)
+			if (inverted)
 			{
 				ChartUtilities.Swap(ref pmb.m_firstSeries,ref pmb.m_lastSeries);
 			}
-			pmb.m_seriesSign=(r?-1:1);
+			pmb.m_seriesSign=(inverted?-1:1);
 			pmb.m_currentSeries=pmb.m_firstSeries-pmb.m_seriesSign;
 		}
 		void ILegendItemCollection.AfterLoop(PaintMarkBase pmb)
 		{
 		}
 
-		bool ILegendItemCollection.NextItem(PaintMarkBase pmb,bool r,out string gw,out string legend,out ILegendBoxItem line,out int itemIndex)
+		bool ILegendItemCollection.NextItem(PaintMarkBase pmb,bool hasKeyLegends,out string key,out string legend,out ILegendBoxItem line,out int itemIndex)
 		{
-			gw=null;
+			key=null;
 			// Stops once the last index has been visited; with an empty collection last is -1 and
 			// the start is -1, so no item is returned.
 			if (pmb.m_currentSeries==pmb.m_lastSeries)

@@ -59,14 +59,14 @@ namespace ChartFX.WinForms
 			return false;
 		}
 
-		/// <summary>Walks the items from the first to the last, or back when r is set.</summary>
-		void ILegendItemCollection.BeforeLoop(PaintMarkBase pmb, bool r, bool r_this, ref bool showPoints)
+		/// <summary>Walks the items from the first to the last, or back when inverted is set.</summary>
+		void ILegendItemCollection.BeforeLoop(PaintMarkBase pmb, bool inverted, bool flipWithLayout, ref bool showPoints)
 		{
 			pmb.m_firstSeries = 0;
 			pmb.m_lastSeries = Count - 1;
-			if (r)
+			if (inverted)
 				ChartUtilities.Swap(ref pmb.m_firstSeries, ref pmb.m_lastSeries);
-			pmb.m_seriesSign = (r ? -1 : 1);
+			pmb.m_seriesSign = (inverted ? -1 : 1);
 			pmb.m_currentSeries = pmb.m_firstSeries - pmb.m_seriesSign;
 		}
 
@@ -74,9 +74,9 @@ namespace ChartFX.WinForms
 		{
 		}
 
-		bool ILegendItemCollection.NextItem(PaintMarkBase pmb, bool r, out string gw, out string legend, out ILegendBoxItem item, out int itemIndex)
+		bool ILegendItemCollection.NextItem(PaintMarkBase pmb, bool hasKeyLegends, out string key, out string legend, out ILegendBoxItem item, out int itemIndex)
 		{
-			gw = null;
+			key = null;
 			if (pmb.m_currentSeries == pmb.m_lastSeries)
 			{
 				legend = null;
