@@ -478,7 +478,7 @@ namespace ChartFX.WinForms
 			}
 			gx.CurrentObject = null;
 		}
-		private void Paint(MarkPainter scaler, Rectangle bounds, bool isVertical, Color color0)
+		private void Paint(MarkPainter scaler, Rectangle bounds, bool isVertical, Color foreColor)
 		{
 			if (String.IsNullOrEmpty(m_strText))
 				return;
@@ -527,7 +527,7 @@ namespace ChartFX.WinForms
 			else
 				nAngle = 0;
 
-			Color clrText = color0;
+			Color clrText = foreColor;
 			StringAlignment saHorz = this.m_saAlignment;
 			StringAlignment saVert = this.m_saLineAlignment;
 
