@@ -1029,7 +1029,7 @@ namespace ChartFX.WinForms
 			this.cmdMenuOwner.Visible = true;
 		}
 
-		OptionsPage [] IPropertyPageProvider.CreatePages(OptionsDialog ptc)
+		OptionsPage [] IPropertyPageProvider.CreatePages(OptionsDialog dialog)
 		{
 			// There are always exactly three pages, in this order: general, series and axis.
 			OptionsPage [] pcPages = new OptionsPage[3];

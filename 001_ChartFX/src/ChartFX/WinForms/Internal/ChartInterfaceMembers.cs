@@ -66,7 +66,7 @@ namespace ChartFX.WinForms.Internal
 
 	internal partial interface IPropertyPageProvider
 	{
-		OptionsPage[] CreatePages(OptionsDialog ptc);
+		OptionsPage[] CreatePages(OptionsDialog dialog);
 	}
 }
 
