@@ -283,15 +283,15 @@ namespace ChartFX.WinForms
 				styles = (AxisStyles)PB.Serialize("Style", styles, AxisStyles.Default);
 				if((PB.Flags & SerializeFlags.Flags) != 0 )
 				{
-					uint u;
-					u = (uint)styles;
-					u = ChartUtilities.SerializeFlag(PB, "AutoScale", u, (uint)AxisStyles.AutoScale, true, true);
-					u = ChartUtilities.SerializeFlag(PB, "Notify", u, (uint)AxisStyles.Notify, false, true);
-					u = ChartUtilities.SerializeFlag(PB, "Visible", u, (uint)AxisStyles.Hide, true, false);
-					u = ChartUtilities.SerializeFlag(PB, "ForceZero", u, (uint)AxisStyles.ForceZero, true, true);
-					u = ChartUtilities.SerializeFlag(PB, "Staggered", u, (uint)AxisStyles.Staggered, false, true);
-					u = ChartUtilities.SerializeFlag(PB, "Inverted", u, (uint)AxisStyles.Inverted, false, true);
-					styles = (AxisStyles) u;
+					uint styleBits;
+					styleBits = (uint)styles;
+					styleBits = ChartUtilities.SerializeFlag(PB, "AutoScale", styleBits, (uint)AxisStyles.AutoScale, true, true);
+					styleBits = ChartUtilities.SerializeFlag(PB, "Notify", styleBits, (uint)AxisStyles.Notify, false, true);
+					styleBits = ChartUtilities.SerializeFlag(PB, "Visible", styleBits, (uint)AxisStyles.Hide, true, false);
+					styleBits = ChartUtilities.SerializeFlag(PB, "ForceZero", styleBits, (uint)AxisStyles.ForceZero, true, true);
+					styleBits = ChartUtilities.SerializeFlag(PB, "Staggered", styleBits, (uint)AxisStyles.Staggered, false, true);
+					styleBits = ChartUtilities.SerializeFlag(PB, "Inverted", styleBits, (uint)AxisStyles.Inverted, false, true);
+					styles = (AxisStyles) styleBits;
 				}
 
 				this.valueFormat = (ValueFormat)PB.Serialize("LabelsFormat", this.valueFormat, "ValueFormat", ObjFlags.None);
