@@ -249,11 +249,9 @@ namespace ChartFX.WinForms
 			if (cacheImage)
 				pea.Graphics.DrawImage(tempBitmap, Point.Empty);
 
-			ChartFX.WinForms.Internal.ScaleInfoBase scaleInfo = si;
-
 			// Clear Redraw only after a full paint, so that the next paint can reuse the cached
 			// bitmap.
-			scaleInfo.m_pendingUpdates &= ~RepaintFlags.Redraw;
+			this.si.m_pendingUpdates &= ~RepaintFlags.Redraw;
 			DrawCredits(pea.Graphics);
 			((IDisposable)gx).Dispose();
 		}
