@@ -20,12 +20,12 @@ namespace ChartFX.WinForms
 	{
 		private Chart core;
 		private IAmbient ambient;
-		private ScaleInfoBase si;
+		private ScaleInfoBase scaleInfo;
 		private Rectangle displayRectangle;
 		private HitType hitType;
 		private IUIObject resizeUIObject;
 		private IUIObjectTrack mouseTracker;
-		private ToolTipController ttm;
+		private ToolTipController toolTips;
 		private bool suspendToolTip;
 		private TrackMode tracking;
 		private Point trackedLine;
@@ -42,7 +42,7 @@ namespace ChartFX.WinForms
 			this.SuspendLayout();
 			this.core = core;
 			this.ambient = core;
-			this.si = ambient.ScaleInfo;
+			this.scaleInfo = ambient.ScaleInfo;
 
 			this.SetStyle(
 				ControlStyles.UserPaint
@@ -58,7 +58,7 @@ namespace ChartFX.WinForms
 			// sets it back from the DoubleBuffer extra style.
 			SetStyle(ControlStyles.Selectable | ControlStyles.OptimizedDoubleBuffer, false);
 
-			this.ttm = new ToolTipController(this, this, 2000, 30000);
+			this.toolTips = new ToolTipController(this, this, 2000, 30000);
 			this.highlightManager = core.Highlight;
 			AttachHighlightHandler(true);
 			zoomCursor = new Cursor(typeof(ChartSurface), "Res.ZoomCursor.ico");
@@ -72,7 +72,7 @@ namespace ChartFX.WinForms
 		protected override void Dispose(bool disposing)
 		{
 			if (disposing)
-				ttm.Dispose();
+				toolTips.Dispose();
 			if (tempBitmap != null)
 			{
 				tempBitmap.Dispose();
@@ -164,7 +164,7 @@ namespace ChartFX.WinForms
 			// working instead of breaking mouse handling.
 			try
 			{
-				this.ttm.Show(text);
+				this.toolTips.Show(text);
 			}
 			catch (System.Security.SecurityException ) {}
 		}
@@ -173,7 +173,7 @@ namespace ChartFX.WinForms
 		{
 			try
 			{
-				this.ttm.Clear();
+				this.toolTips.Clear();
 			}
 			catch (System.Security.SecurityException ) {}
 		}
@@ -182,7 +182,7 @@ namespace ChartFX.WinForms
 		{
 			try
 			{
-				this.ttm.Update(text);
+				this.toolTips.Update(text);
 			}
 			catch (System.Security.SecurityException ) {}
 		}
@@ -221,7 +221,7 @@ namespace ChartFX.WinForms
 					// The cached image is reused only while no Redraw is pending. Clearing Redraw
 					// at the end of OnPaint, and setting it in InvalidateMarkerRegion, decide
 					// whether the chart is drawn again or the bitmap is simply copied.
-					if ((this.si.m_pendingUpdates & RepaintFlags.Redraw) == 0)
+					if ((this.scaleInfo.m_pendingUpdates & RepaintFlags.Redraw) == 0)
 					{
 						pea.Graphics.DrawImage(tempBitmap, bounds.Location);
 						DrawCredits(pea.Graphics);
@@ -251,7 +251,7 @@ namespace ChartFX.WinForms
 
 			// Clear Redraw only after a full paint, so that the next paint can reuse the cached
 			// bitmap.
-			this.si.m_pendingUpdates &= ~RepaintFlags.Redraw;
+			this.scaleInfo.m_pendingUpdates &= ~RepaintFlags.Redraw;
 			DrawCredits(pea.Graphics);
 			((IDisposable)gx).Dispose();
 		}
@@ -517,7 +517,7 @@ namespace ChartFX.WinForms
 			}
 
 			// Skip hit testing and cursor changes while the tooltip controller reports this state.
-			if (this.ttm.MouseNotMoved())
+			if (this.toolTips.MouseNotMoved())
 				return;
 
 			if (this.highlightManager != null)
@@ -672,7 +672,7 @@ namespace ChartFX.WinForms
 			// both deltas become the smaller one, 10, which gives (90,90,20,20).
 			this.selection = new Rectangle(this.beginTrack.X - deltaX, this.beginTrack.Y - deltaY, deltaX * 2, deltaY * 2);
 			// clip to the plot area
-			this.selection.Intersect((Rectangle)this.si.m_rcChart);
+			this.selection.Intersect((Rectangle)this.scaleInfo.m_rcChart);
 
 			this.trackedLine = new System.Drawing.Point(x, y);
 			this.InvalidateHi();
@@ -681,7 +681,7 @@ namespace ChartFX.WinForms
 			if (this.tracking != TrackMode.Drag || !this.core.ToolTips)
 				return;
 
-			if (this.si.m_bHorizontal)
+			if (this.scaleInfo.m_bHorizontal)
 				ChartUtilities.Exchange(ref x, ref y);
 
 			text = string.Format(this.core.Culture, "{0}, {1}",
@@ -747,7 +747,7 @@ namespace ChartFX.WinForms
 				return;
 			}
 
-			Rectangle original = RectangleToScreen((Rectangle)this.si.m_rcControl);
+			Rectangle original = RectangleToScreen((Rectangle)this.scaleInfo.m_rcControl);
 			// A drag that has not moved yet has an empty trackedLine, so no crosshair is drawn.
 			if (this.trackedLine.IsEmpty)
 				return;
@@ -774,7 +774,7 @@ namespace ChartFX.WinForms
 
 			// Cases the strip scroll can't handle (3D, uneven spacing, X data) fall back to a full
 			// repaint.
-			if (this.si.IsFlag(AttributesFlags.Show3D) || !this.si.EvenSpacing || this.si.m_bUseXData)
+			if (this.scaleInfo.IsFlag(AttributesFlags.Show3D) || !this.scaleInfo.EvenSpacing || this.scaleInfo.m_bUseXData)
 			{
 				this.Repaint();
 				return;
@@ -787,29 +787,29 @@ namespace ChartFX.WinForms
 				if (this.tracking != TrackMode.None)
 					this.InvalidateHi();
 
-				Rectangle front = (Rectangle)this.si.m_rcChart;
+				Rectangle front = (Rectangle)this.scaleInfo.m_rcChart;
 				double step = bMinorStep ? Math.Abs(axis.MinorStep) : 1d;
-				bool centered = (this.si.m_dwTypeProp & GalleryProp.Centered) != 0 && !this.si.m_bUseXData;
-				int halfDist = centered ? this.si.m_xyDist / 2 : 0;
+				bool centered = (this.scaleInfo.m_dwTypeProp & GalleryProp.Centered) != 0 && !this.scaleInfo.m_bUseXData;
+				int halfDist = centered ? this.scaleInfo.m_xyDist / 2 : 0;
 				// This is the scroll distance in pixels, with the opposite sign to the offset. For
 				// example, an offset of 2 with step 1 and 15 pixels per unit gives -30.
 				int scroll = (int)(-(nOffset * step * axis.PixelsPerUnit));
 				// This is the width of the marks strip. For example, with a spacing of 20 and 10
 				// marks it is 180 when centered (the gaps between marks) and 200 otherwise.
 				int width = centered
-					? this.si.m_xyDist * (this.si.m_nNumMark - 1)
-					: this.si.m_xyDist * this.si.m_nNumMark;
+					? this.scaleInfo.m_xyDist * (this.scaleInfo.m_nNumMark - 1)
+					: this.scaleInfo.m_xyDist * this.scaleInfo.m_nNumMark;
 				int axisSize;
 				if (bAxis)
 				{
 					ChartFX.WinForms.Internal.GraphicsEx graphics = new ChartFX.WinForms.Internal.GraphicsEx(CreateGraphics());
-					axisSize = axis.MeasureAxisSize(this.si, graphics);
+					axisSize = axis.MeasureAxisSize(this.scaleInfo, graphics);
 					graphics.Dispose();
 				}
 				else
 					axisSize = 6;
 
-				if (this.si.m_bHorizontal)
+				if (this.scaleInfo.m_bHorizontal)
 				{
 					front.X -= axisSize;
 					front.Width += axisSize;
@@ -824,7 +824,7 @@ namespace ChartFX.WinForms
 					front.Width = width - 1;
 					ChartUtilities.ScrollRectangle(this, scroll, 0, front, ChartAlignment.Stretch);
 					Rectangle mark = front;
-					int markSize = (this.si.m_dwTypeProp & GalleryProp.Marker) != 0
+					int markSize = (this.scaleInfo.m_dwTypeProp & GalleryProp.Marker) != 0
 						? this.core.AllSeries.Attributes.markerSize
 						: 0;
 
@@ -849,18 +849,18 @@ namespace ChartFX.WinForms
 					}
 					else
 					{
-						mark.Y = this.si.m_rcChart.bottom + 1;
-						mark.Height = this.si.m_rcControl.bottom - mark.Y;
+						mark.Y = this.scaleInfo.m_rcChart.bottom + 1;
+						mark.Height = this.scaleInfo.m_rcControl.bottom - mark.Y;
 						// The label area is repainted only within one axis step of each plot edge,
 						// where labels enter or leave.
 						int subtractDim = (int)Math.Abs(axis.CurrentStep * axis.PixelsPerUnit);
-						mark.X = this.si.m_rcControl.left;
-						mark.Width = (this.si.m_rcChart.left + subtractDim) - mark.X;
+						mark.X = this.scaleInfo.m_rcControl.left;
+						mark.Width = (this.scaleInfo.m_rcChart.left + subtractDim) - mark.X;
 
 						this.Invalidate(mark);
 
-						mark.X = this.si.m_rcChart.right - subtractDim;
-						mark.Width = this.si.m_rcControl.right - mark.X;
+						mark.X = this.scaleInfo.m_rcChart.right - subtractDim;
+						mark.Width = this.scaleInfo.m_rcControl.right - mark.X;
 
 						this.Invalidate(mark);
 					}
@@ -921,7 +921,7 @@ namespace ChartFX.WinForms
 		}
 		void ResetCursorForResize()
 		{
-			this.Cursor = (this.si.m_bHorizontal)
+			this.Cursor = (this.scaleInfo.m_bHorizontal)
 				?	Cursors.VSplit
 				:	Cursors.HSplit;
 		}
@@ -932,7 +932,7 @@ namespace ChartFX.WinForms
 		protected override void OnMouseEnter(EventArgs e)
 		{
 			base.OnMouseEnter (e);
-			ttm.MouseEntered(this, this);
+			toolTips.MouseEntered(this, this);
 			if (this.highlightManager != null)
 				this.highlightManager.OnMouseEnter(this);
 			this.core.OnMouseEnter(e);
@@ -943,7 +943,7 @@ namespace ChartFX.WinForms
 			base.OnMouseLeave (e);
 			if (this.mouseTracker == null) // prevent losing mouse capture while D&D
 			{
-				ttm.MouseLeft();
+				toolTips.MouseLeft();
 				if (this.highlightManager != null)
 					this.highlightManager.OnMouseLeave(this);
 			}
@@ -970,7 +970,7 @@ namespace ChartFX.WinForms
 		protected override void OnHandleDestroyed(EventArgs e)
 		{
 			base.OnHandleDestroyed(e);
-			ttm.WindowDestroyed();
+			toolTips.WindowDestroyed();
 			if (this.creditsBanner != null)
 			{
 				this.creditsBanner.Dispose();
@@ -1047,19 +1047,19 @@ namespace ChartFX.WinForms
 			Rectangle repaint;
 			store.HitTestMarker(0, 0, true, out repaint, bHorizontal);
 			// hipoint is true when the point is the first visible one (the scroll position).
-			bool hipoint = (nPoint == this.si.m_nScrollPos);
+			bool hipoint = (nPoint == this.scaleInfo.m_nScrollPos);
 			// When scrolling, extend by one spacing toward the previous point so that the segment
 			// joining them is included.
 			if (!hipoint && bScroll)
 			{
-				if (this.si.m_bHorizontal)
+				if (this.scaleInfo.m_bHorizontal)
 				{
-					repaint.Height += (this.si.m_xyDist);
+					repaint.Height += (this.scaleInfo.m_xyDist);
 				}
 				else
 				{
-					repaint.X -= (this.si.m_xyDist);
-					repaint.Width += (this.si.m_xyDist);
+					repaint.X -= (this.scaleInfo.m_xyDist);
+					repaint.Width += (this.scaleInfo.m_xyDist);
 				}
 			}
 
@@ -1068,13 +1068,13 @@ namespace ChartFX.WinForms
 
 			// Mark Redraw, so a cached image is drawn again instead of being reused for this
 			// region.
-			this.si.m_pendingUpdates |= RepaintFlags.Redraw;
+			this.scaleInfo.m_pendingUpdates |= RepaintFlags.Redraw;
 			Invalidate(repaint);
 
 			if (hipoint && bScroll)
 			{
 				// also repaint last point only for one who appears on left side.
-				store.m_currentPoint = this.si.m_nNumMark + this.si.m_nScrollPos - 1;
+				store.m_currentPoint = this.scaleInfo.m_nNumMark + this.scaleInfo.m_nScrollPos - 1;
 				store.HitTestMarker(0, 0, true, out repaint, bHorizontal);
 				if (nLegOff != 0)
 					repaint.Inflate(nLegOff, nLegOff);
