@@ -211,13 +211,13 @@ using ChartFX.WinForms.Internal.Highlight;
             {
                 // A wrapping format gets the adjusted band size as its height, so wrapped lines
                 // stay inside the reserved axis band.
-                if ((attributes.udt.FormatFlags & StringFormatFlags.NoWrap) == 0)
+                if ((attributes.textDrawer.FormatFlags & StringFormatFlags.NoWrap) == 0)
                     labelRect.Height = info.adjustedSize;
-                attributes.udt.DrawString(info.gx, attributes.font, text, ref labelRect);
+                attributes.textDrawer.DrawString(info.gx, attributes.font, text, ref labelRect);
             }
             else
             {
-                attributes.udt.DrawString(info.gx, attributes.font, text, point);
+                attributes.textDrawer.DrawString(info.gx, attributes.font, text, point);
             }
         }
 

@@ -193,18 +193,18 @@ namespace ChartFX.WinForms
 				}
 
 				SectionAttributes sa = new SectionAttributes();
-				sa.udt = new DrawText( maskColor, ab.alignment, ab.lineAlignment, style, innerGrid);
-				sa.udt.Trimming = labelTrimming;
+				sa.textDrawer = new DrawText( maskColor, ab.alignment, ab.lineAlignment, style, innerGrid);
+				sa.textDrawer.Trimming = labelTrimming;
 				sa.font = ambientFont.Get(Ambient);
 				sa.colorInterlaced = backColorInterlaced;
 				sa.interlaced = this.Grids.Interlaced;
 				PaintAxisSection(painter, rects, flags, paint, ref sa, ref ab, from, to);
 				section = ab.axisSection;
-				sa.udt.Color = lightAxisLineColor;
+				sa.textDrawer.Color = lightAxisLineColor;
 				int xAct = ab.xAct, yAct = ab.yAct;
 				PaintGridTick(painter, ref ab, ref sa, xAct, yAct);
 				// The text drawer is released here because it is created anew on every paint.
-				sa.udt.Dispose();
+				sa.textDrawer.Dispose();
 			}
 
 			// Once something is detected, the title and custom grid layer are not processed.

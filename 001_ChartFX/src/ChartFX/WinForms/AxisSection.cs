@@ -128,8 +128,8 @@ namespace ChartFX.WinForms
 			attributes.showGrid = showGrid && attributes.showGrid;
 			attributes.interlaced = Grids.Interlaced;
 			attributes.colorInterlaced = painter.GetStateColor(Grids.InterlacedColor, sectionState);
-			if (attributes.udt != null)
-				attributes.udt.Color = painter.GetStateColor(TextColor, textState);
+			if (attributes.textDrawer != null)
+				attributes.textDrawer.Color = painter.GetStateColor(TextColor, textState);
 		}
 
 		void IRequiresAmbient.SetAmbient(IAmbient ambient)

@@ -102,8 +102,8 @@ namespace ChartFX.WinForms
 			if (found != null)
 			{
 				saved = attributes;
-				if (attributes.udt != null)
-					savedTextColor = attributes.udt.Color;
+				if (attributes.textDrawer != null)
+					savedTextColor = attributes.textDrawer.Color;
 				applied = true;
 				found.ApplyAttributes(painter, major, ref attributes);
 			}
@@ -120,8 +120,8 @@ namespace ChartFX.WinForms
 			if (attributes.penGrid != null && attributes.penGrid != saved.penGrid)
 				attributes.penGrid.Dispose();
 			attributes = saved;
-			if (attributes.udt != null)
-				attributes.udt.Color = savedTextColor;
+			if (attributes.textDrawer != null)
+				attributes.textDrawer.Color = savedTextColor;
 			applied = false;
 		}
 	}

@@ -8,7 +8,7 @@ namespace ChartFX.WinForms
 	/// the interlaced bands, and the grid line's pen, tick marks and visibility.</summary>
 	internal struct SectionAttributes
 	{
-		public DrawText udt;
+		public DrawText textDrawer;
 		public Font font;
 		public bool interlaced;
 		public Color colorInterlaced;
