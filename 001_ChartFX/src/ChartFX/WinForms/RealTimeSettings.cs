@@ -6,7 +6,7 @@ using ChartFX.WinForms.Internal;
 namespace ChartFX.WinForms
 {
 	public class RealTimeSettings : IPersistable
-	{	private IDataEx da;
+	{	private IDataEx data;
 		private IDataAmbient ambient;
 		private Line loopMarker;
 		private int bufferSize;
@@ -29,7 +29,7 @@ namespace ChartFX.WinForms
 
 		internal void Attach(DataValues data)
 		{
-			this.da = data;
+			this.data = data;
 			this.ambient = data.Ambient;
 		}
 		#endregion
@@ -57,7 +57,7 @@ namespace ChartFX.WinForms
 			// An insert that has not filled the buffer leaves the added points shifted in.
 			// Shifting them back restores the order before the head is cleared.
 			if ((this.realTimeFlags & RealTimeFlags.AddingValuesInsert) != 0 && (this.realTimeFlags & RealTimeFlags.BufferFull) == 0)
-				this.da.ShiftData(this.addedPoints);
+				this.data.ShiftData(this.addedPoints);
 
 			this.realTimeFlags &= ~RealTimeFlags.BufferFull;
 		}
@@ -143,13 +143,13 @@ namespace ChartFX.WinForms
 				// Resizing rebuilds the data. Series are kept, and the point count is clipped to
 				// the new size, so points beyond it are lost.
 				this.bufferSize = value;
-                int series = this.da.Series;
-                int points = this.da.Points;
-                this.da.SuspendUpdate();
-                this.da.Clear();
-                this.da.Series = series;
-                this.da.Points = System.Math.Min(points, this.bufferSize);
-             	this.da.ResumeUpdate();
+                int series = this.data.Series;
+                int points = this.data.Points;
+                this.data.SuspendUpdate();
+                this.data.Clear();
+                this.data.Series = series;
+                this.data.Points = System.Math.Min(points, this.bufferSize);
+             	this.data.ResumeUpdate();
 				Invalidate(RepaintFlags.FullInvalidate);
 			}
 		}
@@ -215,7 +215,7 @@ namespace ChartFX.WinForms
                                     : RealTimeFlags.AddingValuesInsert;
             // The current point count is saved first, because the requested count is added onto
             // it.
-            this.pointOffset = this.da.Points;
+            this.pointOffset = this.data.Points;
             this.addedPoints = points;
             points += this.pointOffset;
 
@@ -227,9 +227,9 @@ namespace ChartFX.WinForms
 				points = this.bufferSize;
 			}
 
-			this.da.Points = points;
+			this.data.Points = points;
 			// Updates stay suspended until EndAddData calls ResumeUpdate.
-			this.da.SuspendUpdate();
+			this.data.SuspendUpdate();
 		}
 		#endregion
 
@@ -307,7 +307,7 @@ namespace ChartFX.WinForms
 			// again.
 			this.realTimeFlags &= ~(RealTimeFlags.AddingValuesAdd | RealTimeFlags.AddingValuesInsert);
             this.addedPoints = 0;
-            this.da.ResumeUpdate();
+            this.data.ResumeUpdate();
 
 			if (fullRepaint)
 				this.Invalidate(RepaintFlags.FullInvalidateMoveHScroll | RepaintFlags.IgnorePointLabelSpacing);
