@@ -46,7 +46,7 @@ namespace ChartFX.WinForms.Internal.UI
         private CommandComboBox cbGallery;
         private CommandComboBox cbScheme;
 
-        private ResourceSet rm;
+        private ResourceSet resourceSet;
         private Chart chart;
         private IAmbient ambientSelection;
         private SeriesAttributes sselection;
@@ -65,7 +65,7 @@ namespace ChartFX.WinForms.Internal.UI
         /// <exclude />
         public SeriesEditorPanel(ResourceSet rmCommands)
         {
-            rm = rmCommands;
+            resourceSet = rmCommands;
         }
 
         /// <exclude />
@@ -128,7 +128,7 @@ namespace ChartFX.WinForms.Internal.UI
         {
             SuspendLayout();
             
-            ResourceContext resources = new ResourceContext(rm, typeof(SeriesEditorPanel));
+            ResourceContext resources = new ResourceContext(resourceSet, typeof(SeriesEditorPanel));
             CommandCollection commands = chart.Commands;
             
             this.lbBorderColor = OptionsDialog.CreateLabel(resources, "lbBorderColor");
