@@ -639,9 +639,9 @@ namespace ChartFX.WinForms
             Pen rightPen = pen;
             if (!this.attributes.Enabled)
             {
-                // In flat mode the face bits in mask 0x3E0000 are cleared, so no top, bottom or
+                // In flat mode the back, side, top and bottom face bits are cleared, so no top, bottom or
                 // side faces are drawn.
-                face &= ~(Face)0x3E0000;
+                face &= ~(Face.Back | Face.Right | Face.Left | Face.Top | Face.Bottom);
                 if (effect == BorderEffect.Raised)
                 {
                     leftPen = this.lightPen;
@@ -795,7 +795,7 @@ namespace ChartFX.WinForms
                         this.DrawFace(g, plane, 4, fill, border, facePen, face);
                         // Each flag is cleared after its face is drawn, so only the bits for faces
                         // that were actually drawn remain in face.
-                        face &= ~(Face)0x4000000;
+                        face &= ~Face.RightBorder;
                     }
                 }
                 if ((face & Face.Left) != 0)
@@ -810,7 +810,7 @@ namespace ChartFX.WinForms
                     if (normal.z > 0)
                     {
                         this.DrawFace(g, plane, 4, fill, border, facePen, face);
-                        face &= ~(Face)0x2000000;
+                        face &= ~Face.LeftBorder;
                     }
                 }
             }

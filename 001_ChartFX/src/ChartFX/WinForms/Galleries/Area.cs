@@ -139,7 +139,7 @@ namespace ChartFX.WinForms.Galleries
 				else if (cell.Value == double.MaxValue)
 				{
 					faces |= Face.NoSideBorders;
-					startFaces &= ~(Face) (3 << 25);
+					startFaces &= ~(Face.LeftBorder | Face.RightBorder);
 				}
 
 				// The first region, or the first one after a hidden gap when gaps are not

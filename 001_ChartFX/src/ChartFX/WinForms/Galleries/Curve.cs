@@ -577,12 +577,12 @@ namespace ChartFX.WinForms.Galleries
 				Face faceSide;
 
 				if (xa <= xb)
-					faceSide = pmb.m_bDetecting ? (Face)0x80000 : (Face)0x40000;
+					faceSide = pmb.m_bDetecting ? Face.Left : Face.Right;
 				else
 				{
 					Swap( ref xa, ref xb );
 					Swap( ref ya, ref yb );
-					faceSide = pmb.m_bDetecting ? (Face)0x40000 : (Face)0x80000;
+					faceSide = pmb.m_bDetecting ? Face.Right : Face.Left;
 				}
 
 				// Only the last segment of a run closes its end with a side face.
