@@ -610,7 +610,7 @@ namespace ChartFX.WinForms
 					else
 					{
 						_Writer.Write((byte)(1));
-						ObjectSerializer(value, (ObjFlags)0);
+						ObjectSerializer(value, ObjFlags.None);
 					}
 				}
 				else

@@ -149,7 +149,7 @@ namespace ChartFX.WinForms
 			}
 			if ( ( fileContents & FileContents.General) != 0)
 			{
-				this.galleryTypes = (IGalleryType[])persist.Serialize( "GalleryArray", this.galleryTypes, null, (ObjFlags)544);
+				this.galleryTypes = (IGalleryType[])persist.Serialize( "GalleryArray", this.galleryTypes, null, ObjFlags.Array | ObjFlags.Final);
 				persist.Serialize( "Volume", ref this.attributes.volume, (short)75);
 				persist.Serialize( "MarkerSize", ref this.attributes.markerSize, (short)3);
 				this.attributes.markerShape = (MarkerShape)persist.Serialize( "MarkerShape", this.attributes.markerShape, MarkerShape.Marble);

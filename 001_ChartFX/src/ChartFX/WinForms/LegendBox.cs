@@ -97,12 +97,12 @@ namespace ChartFX.WinForms
             }
             persist.Serialize("MarginX", ref this.marginX, 5);
             persist.Serialize("MarginY", ref this.marginY, 7);
-            this.itemAttributes = (LegendItemAttributesCollection) persist.Serialize("ItemAttributes", this.itemAttributes, "LegendItemAttributesCollection", (ObjFlags) 4);
+            this.itemAttributes = (LegendItemAttributesCollection) persist.Serialize("ItemAttributes", this.itemAttributes, "LegendItemAttributesCollection", ObjFlags.Collection);
             // Older file versions lack these keys. FileVersion gates each one so that loading an
             // older file keeps the current values.
             if (persist.FileVersion >= 3)
             {
-                this.customItems = (CustomLegendItemCollection) persist.Serialize("CustomItems", this.customItems, "CustomLegendItemCollection", (ObjFlags) 4);
+                this.customItems = (CustomLegendItemCollection) persist.Serialize("CustomItems", this.customItems, "CustomLegendItemCollection", ObjFlags.Collection);
             }
             if (persist.FileVersion >= 4)
             {

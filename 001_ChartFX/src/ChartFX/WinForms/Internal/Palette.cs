@@ -15,7 +15,7 @@ namespace ChartFX.WinForms.Internal
 		private byte[] Series;
 		const short colorct = 49;
 		private byte[] Elem;
-		private const ObjFlags arrayFlags = (ObjFlags)32;
+		private const ObjFlags arrayFlags = ObjFlags.Array;
 		/// <include file='doc\Chart.uex' path='docs/doc[@for="Chart.DefaultPaletteName"]/*' />
 		public const string DefaultPaletteName = "Default";
 		private string name;
