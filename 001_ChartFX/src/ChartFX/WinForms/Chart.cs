@@ -200,9 +200,9 @@ namespace ChartFX.WinForms
 			highlightAttributes = new HighlightAttributes (this);
 			personalizeSettings = new PersonalizeAttributes (this);
 			InitializeDrawSurface ();
-			ambientBackColor = new AmbientColor ((ElementColor)0);
-			ambientColorAccent = new AmbientColor ((ElementColor)2);
-			ambientColorBorder = new AmbientColor ((ElementColor)11);
+			ambientBackColor = new AmbientColor (ElementColor.Background);
+			ambientColorAccent = new AmbientColor (ElementColor.Chart);
+			ambientColorBorder = new AmbientColor (ElementColor.ChartForeground);
 			ambientCulture = default (AmbientCulture);
 			ApplyDefaultBorder ();
 			ApplyDefaultBackground ();
