@@ -10,7 +10,7 @@ namespace ChartFX.WinForms
 
 		public virtual void AdjustRange(ref double min, ref double max)
 		{
-			bool forceZero = !((this.ScaleAxis.Style & AxisStyles.ForceZero) == (AxisStyles)0);
+			bool forceZero = !((this.ScaleAxis.Style & AxisStyles.ForceZero) == AxisStyles.None);
 			double logBase = this.ScaleAxis.LogBase;
 			if (logBase != 0.0)
 			{
@@ -83,7 +83,7 @@ namespace ChartFX.WinForms
 					newStep = AngleMath.TolerantCeiling(step / unit) * unit;
 				}
 			}
-			if ((this.ScaleAxis.Style & AxisStyles.AutoMinorStep) == (AxisStyles)0)
+			if ((this.ScaleAxis.Style & AxisStyles.AutoMinorStep) == AxisStyles.None)
 			{
 				minorStep = 0.0;
 			}
@@ -120,7 +120,7 @@ namespace ChartFX.WinForms
 				}
 				minorStep *= unit;
 			}
-			if ((this.ScaleAxis.Style & AxisStyles.AllowHalf) != (AxisStyles)0 && newStep >= step * 2.0 && newStep > 2.0 / precision)
+			if ((this.ScaleAxis.Style & AxisStyles.AllowHalf) != AxisStyles.None && newStep >= step * 2.0 && newStep > 2.0 / precision)
 			{
 				newStep /= 2.0;
 			}
@@ -134,7 +134,7 @@ namespace ChartFX.WinForms
 			this.Initialize();
 			this.Step = Math.Abs(step);
 			value = base.SeekStart(value, offset);
-			if ((this.ScaleAxis.Style & AxisStyles.AutoFirstLabel) == (AxisStyles)0)
+			if ((this.ScaleAxis.Style & AxisStyles.AutoFirstLabel) == AxisStyles.None)
 			{
 				return 0.0;
 			}
@@ -166,7 +166,7 @@ namespace ChartFX.WinForms
 				}
 				else
 				{
-					showLabel = value == this.Step || (this.ScaleAxis.Style & AxisStyles.ShowIntermediateLogLabels) != (AxisStyles)0;
+					showLabel = value == this.Step || (this.ScaleAxis.Style & AxisStyles.ShowIntermediateLogLabels) != AxisStyles.None;
 				}
 			}
 			return this.NextSample(false, this.Step, ref previous);
