@@ -248,7 +248,7 @@ namespace ChartFX.WinForms
 		{
 			if (m_bDetecting)
 				return;
-			m_flags &= ~(ChartFX.WinForms.Internal.PaintMarkFlags)24;
+			m_flags &= ~(ChartFX.WinForms.Internal.PaintMarkFlags.NewPen | ChartFX.WinForms.Internal.PaintMarkFlags.NewBrush);
 			ChartFX.WinForms.Internal.MultiFlag fillFlags = ChartFX.WinForms.Internal.MultiFlag.Picture | ChartFX.WinForms.Internal.MultiFlag.FillMode | ChartFX.WinForms.Internal.MultiFlag.Color | ChartFX.WinForms.Internal.MultiFlag.BkColor | ChartFX.WinForms.Internal.MultiFlag.Pattern;
 			// An incremental update rebuilds only what the points actually vary. A full update
 			// rebuilds everything.
