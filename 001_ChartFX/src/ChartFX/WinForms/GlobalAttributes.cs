@@ -457,7 +457,7 @@ namespace ChartFX.WinForms
 				// These cases fall back to a chart-wide change instead of a per-series one.
 				if ( ( properties & GalleryProp.NoMulti) != 0
 					|| ( numSeries == seriesCount && this.GalleryTypeEx == null)
-					|| ( properties & (GalleryProp)4096) != ( this.TypeProp & (GalleryProp)4096))
+					|| ( properties & GalleryProp.Axis) != ( this.TypeProp & GalleryProp.Axis))
 				{
 					series = -1;
 				}
@@ -473,7 +473,7 @@ namespace ChartFX.WinForms
 			if ( series == -1)
 			{
 				spreadSeries = false;
-				if ( ( oldProperties & (GalleryProp)268439552) != ( properties & (GalleryProp)268439552))
+				if ( ( oldProperties & (GalleryProp.Axis | GalleryProp.Percentage)) != ( properties & (GalleryProp.Axis | GalleryProp.Percentage)))
 				{
 					repaintFlags |= (RepaintFlags)4111;
 				}
@@ -552,7 +552,7 @@ namespace ChartFX.WinForms
 			// With stacking on, a change in this gallery property between old and new calls for an
 			// extra repaint flag.
 			if ( series == -1 && this.attributes.stacked != Stacked.No
-				&& ( oldProperties & (GalleryProp)16) != ( this.GalleryType.GetProperties( (int)gallery) & (GalleryProp)16))
+				&& ( oldProperties & GalleryProp.Stacked) != ( this.GalleryType.GetProperties( (int)gallery) & GalleryProp.Stacked))
 			{
 				repaintFlags |= (RepaintFlags)2097152;
 			}
