@@ -475,7 +475,7 @@ namespace ChartFX.WinForms
 				spreadSeries = false;
 				if ( ( oldProperties & (GalleryProp.Axis | GalleryProp.Percentage)) != ( properties & (GalleryProp.Axis | GalleryProp.Percentage)))
 				{
-					repaintFlags |= (RepaintFlags)4111;
+					repaintFlags |= RepaintFlags.AllScales | RepaintFlags.Layout;
 				}
 				this.ActivateGallery( gallery, galleryIndex, galleryType, galleryTypeEx, false);
 			}
@@ -543,18 +543,18 @@ namespace ChartFX.WinForms
 			Ambient.ScaleInfo.m_bHorizontal = this.IsHorizontalGallery();
 			if ( wasHorizontal != Ambient.ScaleInfo.m_bHorizontal)
 			{
-				repaintFlags |= (RepaintFlags)524288;
+				repaintFlags |= RepaintFlags.AxesChanged;
 			}
 			if ( !spreadSeries)
 			{
-				repaintFlags |= (RepaintFlags)32768;
+				repaintFlags |= RepaintFlags.Recalc;
 			}
 			// With stacking on, a change in this gallery property between old and new calls for an
 			// extra repaint flag.
 			if ( series == -1 && this.attributes.stacked != Stacked.No
 				&& ( oldProperties & GalleryProp.Stacked) != ( this.GalleryType.GetProperties( (int)gallery) & GalleryProp.Stacked))
 			{
-				repaintFlags |= (RepaintFlags)2097152;
+				repaintFlags |= RepaintFlags.Calculate;
 			}
 			Ambient.Repaint( repaintFlags);
 			Ambient.ReloadLegendBox();
@@ -662,7 +662,7 @@ namespace ChartFX.WinForms
 				if ( attributes.stacked != value)
 				{
 					SetAttribute( AttributeCode.Stacked, value);
-					this.RequestRepaint( (RepaintFlags)2097184);
+					this.RequestRepaint( RepaintFlags.Scale | RepaintFlags.Calculate);
 				}
 			}
 		}
