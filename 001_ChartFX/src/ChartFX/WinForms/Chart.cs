@@ -330,7 +330,7 @@ namespace ChartFX.WinForms
 				chartFont = font;
 				internalFlags |= ChartFlags.FontSupplied;
 			}
-			RepaintParts ((RepaintFlags)1052719);
+			RepaintParts (RepaintFlags.AllScales | RepaintFlags.Scale | RepaintFlags.Layout | RepaintFlags.Series);
 		}
 
 		internal void EnsureCommandBridge (bool attach)
