@@ -191,7 +191,7 @@ namespace ChartFX.WinForms
 			activePalette = DefaultPalette;
 			allowChanges = AllowChanges.Default;
 			SetChartStyles (ChartStyles.Default);
-			smoothing = (SmoothFlags)11;
+			smoothing = SmoothFlags.AntiAlias | SmoothFlags.HighQuality | SmoothFlags.Fast;
 			// Both fields start out pointing at the same DataValues instance.
 			activeDataValues = dataStore = new DataValues (this);
 			chartLayout.TakeData ();
