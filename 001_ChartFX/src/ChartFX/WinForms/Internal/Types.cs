@@ -888,7 +888,7 @@ namespace ChartFX.WinForms.Internal
     }
     public partial interface IAdornment : IDisposable
     {
-        void RecalcLayout(AdornmentItem item, ref Rectangle rect1, ref Rectangle rect2, int flags);
+        void RecalcLayout(AdornmentItem item, ref Rectangle outerRect, ref Rectangle innerRect, int flags);
         void GetInternalOffset(IAdornment adornment, DockArea dockArea, out int x, out int y);
         AdornmentFlags Flags { get; }
         IAdornmentHost Host { get; set; }

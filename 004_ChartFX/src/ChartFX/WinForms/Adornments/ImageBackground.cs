@@ -252,14 +252,14 @@ namespace ChartFX.WinForms.Adornments
 			return AdornmentFlags.DontDrawChildItems;
 		}
 
-		void IAdornment.RecalcLayout(AdornmentItem part, ref Rectangle rect1, ref Rectangle rect2, int fontsize)
+		void IAdornment.RecalcLayout(AdornmentItem part, ref Rectangle outerRect, ref Rectangle innerRect, int flags)
 		{
-			// The second rectangle from layout becomes the bounds that the image is stretched or
+			// The inner rectangle from layout becomes the bounds that the image is stretched or
 			// centred in. If it is empty, the view is used.
-			this.rectBounds = rect2;
+			this.rectBounds = innerRect;
 		}
 
-		void IAdornment.GetInternalOffset(IAdornment adornment, DockArea lea, out int w, out int h)
+		void IAdornment.GetInternalOffset(IAdornment adornment, DockArea dockArea, out int w, out int h)
 		{
 			w = h = 0;
 		}
