@@ -55,109 +55,109 @@ internal class GaugeCoreServiceProxy : ReflectiveServiceProxyBase, ChartFX.WinFo
 		return (int)result;
 	}
 
-	int ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.GetScaleIndex(object arg0)
+	int ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.GetScaleIndex(object scale)
 	{
 		// GetMethod by name alone throws AmbiguousMatchException if the implementing type
 		// overloads this name.
 		System.Reflection.MethodInfo methGetScaleIndex = GetImplementingType().GetMethod("GetScaleIndex");
 		if (methGetScaleIndex == null) throw new Exception("Binding");
-		object[] parameters = new object[]{arg0};
+		object[] parameters = new object[]{scale};
 		object result = methGetScaleIndex.Invoke(GetImplementingObject(), parameters);
 
 		return (int)result;
 	}
 
-	int ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.GetIndicatorCount(int arg0)
+	int ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.GetIndicatorCount(int scaleIndex)
 	{
 		System.Reflection.MethodInfo methGetIndicatorCount = GetImplementingType().GetMethod("GetIndicatorCount");
 		if (methGetIndicatorCount == null) throw new Exception("Binding");
-		object[] parameters = new object[]{arg0};
+		object[] parameters = new object[]{scaleIndex};
 		object result = methGetIndicatorCount.Invoke(GetImplementingObject(), parameters);
 
 		return (int)result;
 	}
 
-	bool ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.IsDraggableIndicator(object arg0)
+	bool ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.IsDraggableIndicator(object indicator)
 	{
 		System.Reflection.MethodInfo methIsDraggableIndicator = GetImplementingType().GetMethod("IsDraggableIndicator");
 		if (methIsDraggableIndicator == null) throw new Exception("Binding");
-		object[] parameters = new object[]{arg0};
+		object[] parameters = new object[]{indicator};
 		object result = methIsDraggableIndicator.Invoke(GetImplementingObject(), parameters);
 
 		return (bool)result;
 	}
 
-	void ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.GetIndicatorIndex(object arg0, out int arg1, out int arg2)
+	void ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.GetIndicatorIndex(object indicator, out int scaleIndex, out int indicatorIndex)
 	{
 		System.Reflection.MethodInfo methGetIndicatorIndex = GetImplementingType().GetMethod("GetIndicatorIndex");
 		if (methGetIndicatorIndex == null) throw new Exception("Binding");
 		// The out arguments must be assigned before they are boxed into the array; -1 is what goes
 		// in as the initial value.
-		arg1 = -1;
-		arg2 = -1;
-		object[] parameters = new object[]{arg0, arg1, arg2};
+		scaleIndex = -1;
+		indicatorIndex = -1;
+		object[] parameters = new object[]{indicator, scaleIndex, indicatorIndex};
 		methGetIndicatorIndex.Invoke(GetImplementingObject(), parameters);
 
 		// Reflection writes out parameters back into the argument array, so the results are read
 		// from slots 1 and 2 after the call.
-		arg1 = (int)parameters[1];
-		arg2 = (int)parameters[2];
+		scaleIndex = (int)parameters[1];
+		indicatorIndex = (int)parameters[2];
 	}
 
-	bool ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.IsMainIndicator(int arg0, int arg1)
+	bool ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.IsMainIndicator(int scaleIndex, int indicatorIndex)
 	{
 		System.Reflection.MethodInfo methIsMainIndicator = GetImplementingType().GetMethod("IsMainIndicator");
 		if (methIsMainIndicator == null) throw new Exception("Binding");
-		object[] parameters = new object[]{arg0, arg1};
+		object[] parameters = new object[]{scaleIndex, indicatorIndex};
 		object result = methIsMainIndicator.Invoke(GetImplementingObject(), parameters);
 
 		return (bool)result;
 	}
 
-	double ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.GetValue(int arg0, int arg1)
+	double ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.GetValue(int scaleIndex, int indicatorIndex)
 	{
 		System.Reflection.MethodInfo methGetValue = GetImplementingType().GetMethod("GetValue");
 		if (methGetValue == null) throw new Exception("Binding");
-		object[] parameters = new object[]{arg0, arg1};
+		object[] parameters = new object[]{scaleIndex, indicatorIndex};
 		object result = methGetValue.Invoke(GetImplementingObject(), parameters);
 
 		return (double)result;
 	}
 
-	string ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.FormatValue(int arg0, int arg1)
+	string ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.FormatValue(int scaleIndex, int indicatorIndex)
 	{
 		System.Reflection.MethodInfo methFormatValue = GetImplementingType().GetMethod("FormatValue");
 		if (methFormatValue == null) throw new Exception("Binding");
-		object[] parameters = new object[]{arg0, arg1};
+		object[] parameters = new object[]{scaleIndex, indicatorIndex};
 		object result = methFormatValue.Invoke(GetImplementingObject(), parameters);
 
 		return (string)result;
 	}
 
-	void ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.CopyIndicatorProperties(object arg0, object arg1)
+	void ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.CopyIndicatorProperties(object source, object target)
 	{
 		System.Reflection.MethodInfo methCopyIndicatorProperties = GetImplementingType().GetMethod("CopyIndicatorProperties");
 		if (methCopyIndicatorProperties == null) throw new Exception("Binding");
-		object[] parameters = new object[]{arg0, arg1};
+		object[] parameters = new object[]{source, target};
 		methCopyIndicatorProperties.Invoke(GetImplementingObject(), parameters);
 	}
 
 	/// <summary>
 	/// Argument order follows the interface signature: the flag first, then the object.
 	/// </summary>
-	void ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.AllowMainObjectRemoval(bool arg0, object arg1)
+	void ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.AllowMainObjectRemoval(bool allow, object mainObject)
 	{
 		System.Reflection.MethodInfo methAllowMainObjectRemoval = GetImplementingType().GetMethod("AllowMainObjectRemoval");
 		if (methAllowMainObjectRemoval == null) throw new Exception("Binding");
-		object[] parameters = new object[]{arg0, arg1};
+		object[] parameters = new object[]{allow, mainObject};
 		methAllowMainObjectRemoval.Invoke(GetImplementingObject(), parameters);
 	}
 
-	bool ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.IsIndicator(object arg0)
+	bool ChartFX.WinForms.Gauge.Designer.Services.IGaugeCoreService.IsIndicator(object value)
 	{
 		System.Reflection.MethodInfo methIsIndicator = GetImplementingType().GetMethod("IsIndicator");
 		if (methIsIndicator == null) throw new Exception("Binding");
-		object[] parameters = new object[]{arg0};
+		object[] parameters = new object[]{value};
 		object result = methIsIndicator.Invoke(GetImplementingObject(), parameters);
 
 		return (bool)result;
