@@ -37,22 +37,22 @@ internal sealed class SignificantDigitRounder
 		int pow = DesignerUtilities.FirstDigitPlace(Math.Abs(d));
 
 		string absText = string.Format(CultureInfo.InvariantCulture, "{0}", Math.Abs(d));
-		int dgt1 = 0;
+		int firstDigit = 0;
 
 		// This takes the first significant digit of the invariant text, such as 4 from "0.0042".
-		foreach (char digt in absText)
+		foreach (char digit in absText)
 		{
-			if (digt == '0' || digt == '.')
+			if (digit == '0' || digit == '.')
 				continue;
 
-			dgt1 = Int32.Parse(digt.ToString(CultureInfo.InvariantCulture));
+			firstDigit = Int32.Parse(digit.ToString(CultureInfo.InvariantCulture));
 			break;
 		}
 
 		int place = (pow < 0) ? pow + 1 : pow;
 
 		double halfStep = Math.Pow(10.0, (double) (place - 2)) * 5.0;
-		double number = dgt1 * Math.Pow(10.0, (double) (place - 1));
+		double number = firstDigit * Math.Pow(10.0, (double) (place - 1));
 
 		// The number is rounded up in steps of half the next lower power of ten, at most twice,
 		// until it reaches dMax. In Inclusive mode it stops when the two are equal.
