@@ -42,8 +42,8 @@ namespace ChartFX.WinForms.Gauge.HitDetection
         public override bool Equals(object other)
         {
             if (!(other is HitTestResult)) return false;
-            HitTestResult o2 = (HitTestResult)other;
-            return o2.Index == this.Index;
+            HitTestResult otherResult = (HitTestResult)other;
+            return otherResult.Index == this.Index;
         }
 
         /// <summary>
