@@ -17,7 +17,7 @@ namespace ChartFX.WinForms.Adornments {
 		internal const string MaskImageFileName = "mask01.bmp";
 		internal const string MaskExtImageFileName = "maskExt01.bmp";
 
-		private AdornmentLayout frm;
+		private AdornmentLayout layout;
 		private AdornmentPainter loader;
 		private bool disposeAfterLoad;
 		private ImageBorderType type;
@@ -71,11 +71,11 @@ namespace ChartFX.WinForms.Adornments {
 		/// <summary>
 		/// One method both reads and writes. When reading, Type and then Color land in the current
 		/// layout first. SetType then rebuilds the loader and carries that color over, because it
-		/// captures frm.SkinColor before disposing.
+		/// captures layout.SkinColor before disposing.
 		/// </summary>
 		void IPersistable.Serialize(bool saving, IPersistBase ps) {
 			type = (ImageBorderType)ps.Serialize("Type", type, ImageBorderType.RoundedShadow);
-			ps.Serialize("Color", ref frm.SkinColor);
+			ps.Serialize("Color", ref layout.SkinColor);
 			if (!saving) {
 				SetType(type, true);
 			}
@@ -93,7 +93,7 @@ namespace ChartFX.WinForms.Adornments {
 			// No loader exists yet, so nothing is disposed here.
 			SetType(type, false);
 			if (!color.IsEmpty) {
-				frm.SetSkinColor(color);
+				layout.SetSkinColor(color);
 			}
 		}
 
@@ -122,13 +122,13 @@ namespace ChartFX.WinForms.Adornments {
 			if (result == null)
 				throw new Exception();
 
-			frm = result.GetLayout();
+			layout = result.GetLayout();
 			loader = result;
 		}
 
 		/// <summary>Releases all resources and dereferences properties and events of this adornment.</summary>
 		void IDisposable.Dispose() {
-			frm.Release();
+			layout.Release();
 			// When disposeAfterLoad is true the loader may be the cached one in TypeInfos, shared
 			// by every border of that type, so it is not disposed here. A custom-file loader
 			// belongs to this instance alone.
@@ -142,14 +142,14 @@ namespace ChartFX.WinForms.Adornments {
 			Color color = Color.Empty;
 			IFrameAmbient amb = null;
 
-			// frm is null only during construction. Otherwise the color and ambient are carried
+			// layout is null only during construction. Otherwise the color and ambient are carried
 			// over to the new layout.
-			if (this.frm != null) {
-				color = frm.SkinColor;
-				amb = frm.Ambient;
+			if (this.layout != null) {
+				color = layout.SkinColor;
+				amb = layout.Ambient;
 			}
 			// This runs after color and ambient are captured, because Dispose releases the current
-			// layout through frm.Release().
+			// layout through layout.Release().
 			if (fDispose) {
 				((IDisposable)this).Dispose();
 			}
@@ -185,21 +185,21 @@ namespace ChartFX.WinForms.Adornments {
 				}
 			}
 
-			frm = frameLoader.GetLayout();
+			layout = frameLoader.GetLayout();
 			loader = frameLoader;
 			disposeAfterLoad = true;
 			if (!color.IsEmpty) {
-				frm.SkinColor = color;
+				layout.SkinColor = color;
 			}
-			frm.Ambient = amb;
+			layout.Ambient = amb;
 			// The layout is replaced, so the host's background element color is pushed again.
 			AdjustColorSchemaToAmbient();
 		}
 
 		private void PaintHorizontalEdge(ref PaintInfo paintInfo, ref Rectangle interiorRect, ref BorderPaintState prms, BorderRegion wkFlagsVEw, BorderRegion wkFlagsVS, BorderRegion wkFlagsVSw, out int upperExtension, out int lowerExtension) {
-			Size szEw = frm.MeasurePiece(wkFlagsVEw);
-			Size szS = frm.MeasurePiece(wkFlagsVS);
-			Size szSw = frm.MeasurePiece(wkFlagsVSw);
+			Size szEw = layout.MeasurePiece(wkFlagsVEw);
+			Size szS = layout.MeasurePiece(wkFlagsVS);
+			Size szSw = layout.MeasurePiece(wkFlagsVSw);
 			bool isBottom = (wkFlagsVEw & BorderRegion.c) != 0;
 			int w = szEw.Width;
 			int h = szEw.Height;
@@ -229,7 +229,7 @@ namespace ChartFX.WinForms.Adornments {
 				// bottom edge, minY is the top edge's extent stored in prms.TopExtent.
 				rc.Y = Math.Max(y0 - szEw.Height, minY);
 			}
-			frm.DrawPiece(paintInfo.gx, wkFlagsVEw, ref rc);
+			layout.DrawPiece(paintInfo.gx, wkFlagsVEw, ref rc);
 			rc.Offset(w, 0);
 			// The middle piece stretches between the two corner pieces. It goes negative when the
 			// interior is narrower than both corners together.
@@ -238,13 +238,13 @@ namespace ChartFX.WinForms.Adornments {
 			if (isBottom) {
 				rc.Y = Math.Max(y0 - szS.Height, minY);
 			}
-			frm.TilePiece(paintInfo.gx, wkFlagsVS, ref rc, isBottom ? loader.ContentRect.Height : loader.ContentRect.Top, true);
+			layout.TilePiece(paintInfo.gx, wkFlagsVS, ref rc, isBottom ? loader.ContentRect.Height : loader.ContentRect.Top, true);
 			rc.X = rc.Right;
 			rc.Size = szSw;
 			if (isBottom) {
 				rc.Y = Math.Max(y0 - szSw.Height, minY);
 			}
-			frm.DrawPiece(paintInfo.gx, wkFlagsVSw, ref rc);
+			layout.DrawPiece(paintInfo.gx, wkFlagsVSw, ref rc);
 			// Outside overlap mode, h is the first corner's height only.
 			upperExtension = h;
 			lowerExtension = szSw.Height;
@@ -268,7 +268,7 @@ namespace ChartFX.WinForms.Adornments {
 		}
 
 		private int PaintSideBorder(ref PaintInfo paintInfo, ref Rectangle rect, int upperExtension, BorderRegion partStatus, ref BorderPaintState prms) {
-			Size sz = frm.MeasurePiece(partStatus);
+			Size sz = layout.MeasurePiece(partStatus);
 
 			if (rect.Height > 0) {
 				int dim = partStatus == BorderRegion.ao ? loader.ContentRect.Left : loader.ContentRect.Width;
@@ -290,7 +290,7 @@ namespace ChartFX.WinForms.Adornments {
 					rect.X = 0;
 					rect.Y = 0;
 				}
-				frm.TilePiece(paintInfo.gx, partStatus, ref rect, dim, false);
+				layout.TilePiece(paintInfo.gx, partStatus, ref rect, dim, false);
 				if (gxOld != null) {
 					gxOld.DrawImage(bitmapTemp, ptTarget.X, ptTarget.Y);
 					((IDisposable)paintInfo.gx).Dispose();
@@ -320,10 +320,10 @@ namespace ChartFX.WinForms.Adornments {
 		[NotifyParentProperty(true)]
 		public Color Color {
 			get {
-				return frm.GetSkinColor();
+				return layout.GetSkinColor();
 			}
 			set {
-				frm.SetSkinColor(value);
+				layout.SetSkinColor(value);
 				if (host != null) {
 					host.OnAdornmentDirty(false, false);
 				}
@@ -352,14 +352,14 @@ namespace ChartFX.WinForms.Adornments {
 		/// <summary>This API supports the product infrastructure and is not intended to be used directly from your code.</summary>
 		[EditorBrowsable(EditorBrowsableState.Never)]
 		public IBorderPainter GetPainter(Color colorExternal) {
-			frm.PrepareColor(loader, colorExternal);
-			return frm;
+			layout.PrepareColor(loader, colorExternal);
+			return layout;
 		}
 
 		/// <summary>This API supports the product infrastructure and is not intended to be used directly from your code.</summary>
 		[EditorBrowsable(EditorBrowsableState.Never)]
 		public bool ShouldSerializeColor() {
-			return !frm.SkinColor.IsEmpty;
+			return !layout.SkinColor.IsEmpty;
 		}
 
 		/// <summary>This API supports the product infrastructure and is not intended to be used directly from your code.</summary>
@@ -457,13 +457,13 @@ namespace ChartFX.WinForms.Adornments {
 					// adjusted only when nParam is zero.
 					if ((loader.Flags & PainterFlags.MaskExternal) != 0) {
 						if (nParam != 0) {
-							frm.InsetByPieces(ref rectangle, true, loader);
+							layout.InsetByPieces(ref rectangle, true, loader);
 						}
 					}
 					else {
-						interiorRectangle = frm.InsetByMargins(ref rectangle, ref loader.LabelRect);
+						interiorRectangle = layout.InsetByMargins(ref rectangle, ref loader.LabelRect);
 						if (nParam == 0) {
-							frm.InsetByPieces(ref rectangle, true, loader);
+							layout.InsetByPieces(ref rectangle, true, loader);
 						}
 					}
 					break;
@@ -515,7 +515,7 @@ namespace ChartFX.WinForms.Adornments {
 
 			set {
 				host = value;
-				frm.Ambient = value.FrameAmbient;
+				layout.Ambient = value.FrameAmbient;
 				AdjustColorSchemaToAmbient();
 			}
 		}
@@ -539,19 +539,19 @@ namespace ChartFX.WinForms.Adornments {
 			int xExt, yExt;
 			Rectangle frameRect = new Rectangle(0, 0, 0, 0);
 
-			frm.ClampToEmpty(ref interiorRect, loader);
+			layout.ClampToEmpty(ref interiorRect, loader);
 			PaintHorizontalEdge(ref paintInfo, ref interiorRect, ref prms, prms.TopStart, prms.TopMiddle, prms.TopEnd, out xExt, out yExt);
 			// The top edge's extent becomes the lower bound (minY) for the bottom edge's pieces.
 			prms.TopExtent = Math.Max(xExt, yExt);
 			frameRect.X = interiorRect.Left;
 			frameRect.Y = interiorRect.Top + xExt;
 			// The left side fills the height between the top corner and the bottom corner piece.
-			frameRect.Height = interiorRect.Height - (xExt + frm.MeasurePiece(prms.BottomStart).Height);
+			frameRect.Height = interiorRect.Height - (xExt + layout.MeasurePiece(prms.BottomStart).Height);
 			int wW;
 			wW = PaintSideBorder(ref paintInfo, ref frameRect, xExt, prms.LeftSide, ref prms);
 			frameRect.X = interiorRect.Right;
 			frameRect.Y = interiorRect.Top + yExt;
-			frameRect.Height = interiorRect.Height - (yExt + frm.MeasurePiece(prms.BottomEnd).Height);
+			frameRect.Height = interiorRect.Height - (yExt + layout.MeasurePiece(prms.BottomEnd).Height);
 			PaintSideBorder(ref paintInfo, ref frameRect, xExt, prms.RightSide, ref prms);
 			xExt += wW;
 			// After this line, the bottom edge hangs from interiorRect.Bottom instead of the top.
@@ -567,26 +567,26 @@ namespace ChartFX.WinForms.Adornments {
 			Rectangle rcBack;
 
 			if ((loader.Flags & PainterFlags.GradientList) != 0) {
-				Rectangle[] parts = frm.PlaceSegments(loader.Borders, rectContent);
+				Rectangle[] parts = layout.PlaceSegments(loader.Borders, rectContent);
 
 				if (parts != null) {
 					Color clrExt, clrInt;
 
-					if (frm.SkinColor.IsEmpty) {
-						clrExt = ((IAmbientDisplay)frm.Ambient).GetElementColor(loader.FillColorKind);
+					if (layout.SkinColor.IsEmpty) {
+						clrExt = ((IAmbientDisplay)layout.Ambient).GetElementColor(loader.FillColorKind);
 					}
 					else {
-						clrExt = frm.SkinColor;
+						clrExt = layout.SkinColor;
 					}
-					clrInt = ((IAmbientDisplay)frm.Ambient).GetElementColor(loader.GradientColorKind);
+					clrInt = ((IAmbientDisplay)layout.Ambient).GetElementColor(loader.GradientColorKind);
 					Brush brush = new LinearGradientBrush(rcOuter, clrExt, clrInt, loader.GradientMode);
 					paintInfo.gx.FillRectangles(brush, parts);
 					brush.Dispose();
 				}
 			}
 
-			frm.PrepareColor(loader, adornmentInfo.clrExternal);
-			frm.ClampToEmpty(ref rectContent, loader);
+			layout.PrepareColor(loader, adornmentInfo.clrExternal);
+			layout.ClampToEmpty(ref rectContent, loader);
 			// dx and dy are how much the interior shrank. They are added to the bottom and right
 			// strips so those strips also cover the shrinkage. For example, an outer width of 200
 			// and an interior width of 180 widen the right strip by 20.
@@ -612,11 +612,11 @@ namespace ChartFX.WinForms.Adornments {
 				}
 				brush.Dispose();
 				if ((loader.Flags & PainterFlags.ExternalCorners) != 0) {
-					frm.PaintOuterCorners(ref paintInfo, ref rcOuter);
+					layout.PaintOuterCorners(ref paintInfo, ref rcOuter);
 				}
 			}
 
-			rcBack = frm.InsetByMargins(ref rectContent, ref loader.LabelRect);
+			rcBack = layout.InsetByMargins(ref rectContent, ref loader.LabelRect);
 			if (!adornmentInfo.bNoBack) {
 				// When both sides use the same background adornment it is painted once. Otherwise
 				// a not fully opaque color lets the info's own background show under the paint
@@ -658,7 +658,7 @@ namespace ChartFX.WinForms.Adornments {
 					parts[n].DrawAdjusted(adornmentInfo.host, paintInfo.gx, ref rectContent);
 				}
 			}
-			frm.InsetByPieces(ref rectContent, false, loader);
+			layout.InsetByPieces(ref rectContent, false, loader);
 		}
 
 		private void PaintBar(ref PaintInfo paintInfo, ref Rectangle rectContent, DockArea area, ref AdornmentInfo adornmentInfo) {
@@ -750,8 +750,8 @@ namespace ChartFX.WinForms.Adornments {
 			rcFrame = rectContent;
 			if (isVertical) {
 				if (!adornmentInfo.bNoAdornment) {
-					Size szTop = frm.MeasurePiece(BorderRegion.at);
-					Size szBottom = frm.MeasurePiece(BorderRegion.av);
+					Size szTop = layout.MeasurePiece(BorderRegion.at);
+					Size szBottom = layout.MeasurePiece(BorderRegion.av);
 
 					if (area == DockArea.Left) {
 						rcFrame.X = rcFrame.Right - loader.BorderWidth;
@@ -761,14 +761,14 @@ namespace ChartFX.WinForms.Adornments {
 					}
 					rcFrame.Y -= loader.ImageRect.Top;
 					rcFrame.Size = szTop;
-					frm.DrawPiece(paintInfo.gx, BorderRegion.at, ref rcFrame);
+					layout.DrawPiece(paintInfo.gx, BorderRegion.at, ref rcFrame);
 					rcFrame.Y += szTop.Height;
 					rcFrame.Height = rectContent.Height + loader.ImageRect.Top + loader.ImageRect.Height - (szTop.Height + szBottom.Height);
-					rcFrame.Width = frm.MeasurePiece(BorderRegion.au).Width;
-					frm.TilePiece(paintInfo.gx, BorderRegion.au, ref rcFrame, loader.ContentRect.Left, false);
+					rcFrame.Width = layout.MeasurePiece(BorderRegion.au).Width;
+					layout.TilePiece(paintInfo.gx, BorderRegion.au, ref rcFrame, loader.ContentRect.Left, false);
 					rcFrame.Y = rectContent.Bottom - szBottom.Height + loader.ImageRect.Height;
 					rcFrame.Size = szBottom;
-					frm.DrawPiece(paintInfo.gx, BorderRegion.av, ref rcFrame);
+					layout.DrawPiece(paintInfo.gx, BorderRegion.av, ref rcFrame);
 				}
 				dim = loader.ImageRect.Width;
 				if (area == DockArea.Right) {
@@ -778,8 +778,8 @@ namespace ChartFX.WinForms.Adornments {
 			}
 			else {
 				if (!adornmentInfo.bNoAdornment) {
-					Size szLeft = frm.MeasurePiece(BorderRegion.aw);
-					Size szRight = frm.MeasurePiece(BorderRegion.ay);
+					Size szLeft = layout.MeasurePiece(BorderRegion.aw);
+					Size szRight = layout.MeasurePiece(BorderRegion.ay);
 
 					if (area == DockArea.Top) {
 						rcFrame.Y = rcFrame.Bottom - loader.Spacing;
@@ -789,14 +789,14 @@ namespace ChartFX.WinForms.Adornments {
 					}
 					rcFrame.X -= loader.TextRect.Left;
 					rcFrame.Size = szLeft;
-					frm.DrawPiece(paintInfo.gx, BorderRegion.aw, ref rcFrame);
+					layout.DrawPiece(paintInfo.gx, BorderRegion.aw, ref rcFrame);
 					rcFrame.X += szLeft.Width;
 					rcFrame.Width = rectContent.Width + loader.TextRect.Left + loader.TextRect.Width - (szLeft.Width + szRight.Width);
-					rcFrame.Height = frm.MeasurePiece(BorderRegion.ax).Height;
-					frm.TilePiece(paintInfo.gx, BorderRegion.ax, ref rcFrame, loader.ContentRect.Left, true);
+					rcFrame.Height = layout.MeasurePiece(BorderRegion.ax).Height;
+					layout.TilePiece(paintInfo.gx, BorderRegion.ax, ref rcFrame, loader.ContentRect.Left, true);
 					rcFrame.X = rectContent.Right - szRight.Width + loader.TextRect.Width;
 					rcFrame.Size = szRight;
-					frm.DrawPiece(paintInfo.gx, BorderRegion.ay, ref rcFrame);
+					layout.DrawPiece(paintInfo.gx, BorderRegion.ay, ref rcFrame);
 				}
 				dim = loader.TextRect.Height;
 				if (area == DockArea.Bottom) {
@@ -808,17 +808,17 @@ namespace ChartFX.WinForms.Adornments {
 
 		private void PaintFrame(ref PaintInfo paintInfo, ref Rectangle rectangle, ref AdornmentInfo adornmentInfo) {
 			BorderRegion top, bottom, left, right;
-			IAdornment item = frm.Inner;
+			IAdornment item = layout.Inner;
 
 			if (item != null) {
 				Color clrSav = adornmentInfo.clrExternal;
-				adornmentInfo.clrExternal = frm.GetSkinColor();
+				adornmentInfo.clrExternal = layout.GetSkinColor();
 				item.Draw(AdornmentItem.Whole, paintInfo.gx, ref rectangle, ref adornmentInfo, ref paintInfo);
 				adornmentInfo.clrExternal = clrSav;
 				return;
 			}
 
-			frm.ClampToEmpty(ref rectangle, loader);
+			layout.ClampToEmpty(ref rectangle, loader);
 			if ((loader.Flags & PainterFlags.InternalRectExtra) != 0) {
 				top = BorderRegion.a3;
 				left = BorderRegion.a4;
@@ -853,7 +853,7 @@ namespace ChartFX.WinForms.Adornments {
 			prms.LeftSide = left;
 			prms.RightSide = right;
 			if (fFill) {
-				Rectangle[] parts = frm.PlaceSegments(loader.Edges, rectangle);
+				Rectangle[] parts = layout.PlaceSegments(loader.Edges, rectangle);
 
 				if (parts != null) {
 					Brush brush = new SolidBrush(adornmentInfo.clrBack);
@@ -871,7 +871,7 @@ namespace ChartFX.WinForms.Adornments {
 			bool fMaskExternal = (loader.Flags & PainterFlags.MaskExternal) != 0;
 
 			if (fMaskExternal) {
-				frm.InsetByPieces(ref rect, true, loader);
+				layout.InsetByPieces(ref rect, true, loader);
 			}
 			if (PaintHelper.IsVerticalDock(area)) {
 				// These reductions must match the ones PaintBar applies, or the layout and the
@@ -904,7 +904,7 @@ namespace ChartFX.WinForms.Adornments {
 		}
 
 		private void ClearUnclaimed(ref Rectangle rect) {
-			IAdornment item = frm.Inner;
+			IAdornment item = layout.Inner;
 
 			if (item != null) {
 				Rectangle rc = rect;
@@ -913,7 +913,7 @@ namespace ChartFX.WinForms.Adornments {
 				return;
 			}
 			// Without an inner adornment, the interior is shrunk by the skin's margin rectangle.
-			rect = frm.InsetByMargins(ref rect, ref loader.MarginRect);
+			rect = layout.InsetByMargins(ref rect, ref loader.MarginRect);
 		}
 	}
 }
