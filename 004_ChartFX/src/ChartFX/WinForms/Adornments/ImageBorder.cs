@@ -41,7 +41,7 @@ namespace ChartFX.WinForms.Adornments {
 				// stands for value n.
 				ImageBorder.TypeInfos[n].ResourceType = (ImageBorderType)n;
 			}
-			// These entries load their resources under the shared type's name (ti.ResourceType in SetType).
+			// These entries load their resources under the shared type's name (typeInfo.ResourceType in SetType).
 			// The layout path passed to the loader stays the requested type's own name.
 			ImageBorder.TypeInfos[(int)ImageBorderType.Arch2].ResourceType = ImageBorderType.Arch;
 			ImageBorder.TypeInfos[(int)ImageBorderType.Arch3].ResourceType = ImageBorderType.Arch;
@@ -111,12 +111,12 @@ namespace ChartFX.WinForms.Adornments {
 			disposeAfterLoad = false;
 
 			if (extension == ".resources") {
-				ResourceLocator rvs = new ResourceLocator(null, fileName);
+				ResourceLocator locator = new ResourceLocator(null, fileName);
 
-				result = new global::AdornmentLayout(rvs, null, rvs, BorderImageFileName, Path.GetFileNameWithoutExtension(fileName) + ".txt", null);
+				result = new global::AdornmentLayout(locator, null, locator, BorderImageFileName, Path.GetFileNameWithoutExtension(fileName) + ".txt", null);
 				// The locator is disposed right after the layout is built, so the layout must read
 				// everything it needs in its constructor.
-				rvs.Dispose();
+				locator.Dispose();
 			}
 
 			if (result == null)
@@ -138,7 +138,7 @@ namespace ChartFX.WinForms.Adornments {
 
 		private void SetType(ImageBorderType t, bool fDispose) {
 			AdornmentPainter frameLoader;
-			int hc = (int)t;
+			int typeIndex = (int)t;
 			Color color = Color.Empty;
 			IFrameAmbient amb = null;
 
@@ -155,16 +155,16 @@ namespace ChartFX.WinForms.Adornments {
 			}
 
 			this.type = t;
-			this.hardCodedItem = hc;
+			this.hardCodedItem = typeIndex;
 
-			BorderStyle ti = ImageBorder.TypeInfos[hc];
+			BorderStyle typeInfo = ImageBorder.TypeInfos[typeIndex];
 			// A loader cached by an earlier instance of the same type is reused as is.
-			if (ti.Loader != null) {
-				frameLoader = ti.Loader;
+			if (typeInfo.Loader != null) {
+				frameLoader = typeInfo.Loader;
 			}
 			else {
 				string path = t.ToString();
-				IDataReader source = new ResourceLocator("Res.", ti.ResourceType.ToString());
+				IDataReader source = new ResourceLocator("Res.", typeInfo.ResourceType.ToString());
 				IDataReader baseSource = source;
 				string subFolder;
 
@@ -177,7 +177,7 @@ namespace ChartFX.WinForms.Adornments {
 				frameLoader = new global::AdornmentLayout(source, null, baseSource, path, null, null);
 				// The new loader is stored so later instances of this type share it.
 				if (ImageBorder.CompletedLoading) {
-					ImageBorder.TypeInfos[hc].KeepLoader(frameLoader);
+					ImageBorder.TypeInfos[typeIndex].KeepLoader(frameLoader);
 				}
 				baseSource.Dispose();
 				if (source != baseSource) {
