@@ -170,7 +170,7 @@ namespace ChartFX.WinForms
 			}
 			if (legendPanel != null)
 			{
-				ILegendItemCollection customItems = (object)legendPanel.CustomItems as ILegendItemCollection;
+				ILegendItemCollection customItems = legendPanel.CustomItems as ILegendItemCollection;
 				if (customItems != null)
 					list.Add(customItems);
 			}

@@ -249,7 +249,7 @@ namespace ChartFX.WinForms {
             // writer's culture.
             tag = tag.ToUpper();            
             textStart.Append((char)9, this.nTabs++);
-            string newTag = String.Format(culture, "<{0}{1}>\r\n", (object)tag, (object)attrs);
+            string newTag = String.Format(culture, "<{0}{1}>\r\n", tag, attrs);
             textStart.Append(newTag);
             // save it for to know the exact tag for the closing</>
             closerStack.Push(new ElementEntry(tag, newTag));
