@@ -162,8 +162,8 @@ namespace ChartFX.WinForms {
       if (minValue == double.MaxValue)
         return;
 
-      // The condition is worked out once so that the same call runs after cachedScaleData.a as before it, even
-      // though cachedScaleData.a may change minValue and dataMax.
+      // The condition is worked out once so that the same call runs after cachedScaleData.AdjustRange as before it, even
+      // though cachedScaleData.AdjustRange may change minValue and dataMax.
       bool inv = minValue > dataMax || (styles & AxisStyles.Inverted) != 0;
       if (inv)
         ChartUtilities.Exchange(ref minValue, ref dataMax);

@@ -90,7 +90,7 @@ namespace ChartFX.WinForms
 				m_eDock = (DockArea)persist.Serialize("Dock", (System.Enum) m_eDock, (System.Enum) DefaultDock);
 				m_saAlignment = (StringAlignment) persist.Serialize("Alignment", (System.Enum) m_saAlignment, (System.Enum) m_saAlignmentDefault);
 				m_saLineAlignment = (StringAlignment) persist.Serialize("LineAlignment", (System.Enum) m_saLineAlignment, (System.Enum) m_saLineAlignmentDefault);
-				// Link.a returns the link to keep, so m_Link may be replaced during loading.
+				// Link.SerializeLink returns the link to keep, so m_Link may be replaced during loading.
 				m_Link = Link.SerializeLink(persist, m_Link);
 				// With the Flags persist flag the flags are read as two separate named values.
 				// Otherwise the whole enum is read as one value whose default is PlotAreaOnly.

@@ -22,8 +22,8 @@ namespace ChartFX.WinForms.Internal.UI
 	}
 
 	/// <summary>
-	/// Reads a designer-style resource set for one form: b names the component whose entries are
-	/// read next ("$this" for the form), c and gs read "component.Property" entries, null when absent.
+	/// Reads a designer-style resource set for one form: SetComponentName names the component whose entries are
+	/// read next ("$this" for the form), GetObject and GetString read "component.Property" entries, null when absent.
 	/// </summary>
 	public class ResourceContext
 	{
