@@ -85,7 +85,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 		// Colors take a fixed layout: -2 for empty, a KnownColor value for system colors, or -1
 		// followed by A, R, G, B bytes.
 		bw.Write(ElementBool); //is not null
-		bw.Write((byte)1); //simple data
+		bw.Write(ElementValue); //simple data
 		if(v.IsEmpty)
 			bw.Write((short)-2); //empty color
 		else
@@ -138,13 +138,13 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 
 	bool IPersistBase.Serialize(string name, ref string v)
 	{
-		return this.Serialize(name, ref v, (string)null);
+		return this.Serialize(name, ref v, null);
 	}
 
 
 	bool IPersistBase.Serialize(string name, ref Gdi.Image v)
 	{
-		return this.Serialize(name, ref v, (ObjFlags)0);
+		return this.Serialize(name, ref v, ObjFlags.None);
 	}
 
 	public object SerializeAsFont(string name, object o, ObjFlags flags)
@@ -286,7 +286,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 	private bool Reference(Type t)
 	{
 		long dummy; //id
-		return Reference(t, out dummy, (ObjFlags)0);
+		return Reference(t, out dummy, ObjFlags.None);
 	}
 
 	/// <summary>
@@ -486,7 +486,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 				{
 					// serialize Color as value type
 					Gdi.Color tmpcolor = (Gdi.Color)v;
-					bw.Write((byte)1);
+					bw.Write(ElementValue);
 					this.Serialize(name, ref tmpcolor, Gdi.Color.Empty);
 				}
 				else
@@ -502,8 +502,8 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 					else
 					{
 						// serialize simple value types
-						bw.Write((byte)1);
-						WriteData(name, v, (ObjFlags)0);
+						bw.Write(ElementValue);
+						WriteData(name, v, ObjFlags.None);
 					}
 
 				}
@@ -512,14 +512,14 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
                 if(itemType.IsArray)
 			{
 				// serialize arrays
-				bw.Write((byte)ElementArray);        // array data
+				bw.Write(ElementArray);        // array data
 				Array(itemType, v);
 			}
 			else
 			{
 				// serialize objects
-				bw.Write((byte)2);
-				Serialize(name, v, null, (ObjFlags)0);
+				bw.Write(ElementObject);
+				Serialize(name, v, null, ObjFlags.None);
 			}
 		}
 		else
@@ -624,7 +624,7 @@ internal sealed class PersistWriter : PersistBase2, IPersistBase
 
 	bool IPersistBase.Serialize(string name, ref Gdi.Font v)
 	{
-		SerializeAsFont(name, v, (ObjFlags)0);
+		SerializeAsFont(name, v, ObjFlags.None);
 		return true;
 	}
 

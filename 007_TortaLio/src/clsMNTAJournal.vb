@@ -710,12 +710,12 @@ Public Class clsMNTAJournal
     ''' in the group.
     ''' </summary>
     Private Overloads Function gf_Validate(ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
-                                ByRef txtObjext As FMerge_TextBox, _
+                                ByRef txtCodeOrDescription As FMerge_TextBox, _
                                 ByRef sFinCode As String, _
                                 ByRef iType As Integer) As Boolean
         Dim dtstDetail As DataSet
         Dim sSQLQuerry As String
-        Dim str As String
+        Dim sCodeOrDescription As String
 
         Try
             gf_Validate = True
@@ -725,18 +725,18 @@ Public Class clsMNTAJournal
             'Validation for   Multiple Entry
             '----------------------------------------------------------------------------------
 
-            str = txtObjext.Text
+            sCodeOrDescription = txtCodeOrDescription.Text
 
             ' Quotes are doubled here directly instead of through SqlLiteral; the effect is the
             ' same.
-            str = str.Replace("'", "''")
+            sCodeOrDescription = sCodeOrDescription.Replace("'", "''")
 
             If iType = 0 Then
                 sSQLQuerry = "SELECT * FROM M_Notes_Journal_Setup_Main WITH (NOLOCK) WHERE GroupCode = '" & intGroupId & "' AND " & _
-                             "NTFS_M_JournalCode = '" & str & "'"
+                             "NTFS_M_JournalCode = '" & sCodeOrDescription & "'"
             Else
                 sSQLQuerry = "SELECT * FROM M_Notes_Journal_Setup_Main WITH (NOLOCK) WHERE GroupCode = '" & intGroupId & "' AND " & _
-                            "NTFS_M_JournalDescription = '" & str & "'"
+                            "NTFS_M_JournalDescription = '" & sCodeOrDescription & "'"
             End If
 
             ' When editing, the rule itself is excluded so an unchanged code or description is not
@@ -752,9 +752,9 @@ Public Class clsMNTAJournal
                     With .Tables(0)
                         If .Rows.Count > 0 Then
                             If iType = 0 Then
-                                ErrorProvider.SetError(txtObjext, clsError.resourcesError.GetString("InvalidCodeUsed"))
+                                ErrorProvider.SetError(txtCodeOrDescription, clsError.resourcesError.GetString("InvalidCodeUsed"))
                             Else
-                                ErrorProvider.SetError(txtObjext, clsError.resourcesError.GetString("InvalidDescriptionUsed"))
+                                ErrorProvider.SetError(txtCodeOrDescription, clsError.resourcesError.GetString("InvalidDescriptionUsed"))
                             End If
 
                             Return False

@@ -635,8 +635,7 @@ Public Class clsTrx_BatchImportMapping
             If .Rows.Count > 0 Then
                 For intRow = 0 To .Rows.Count - 1
                     If .Rows(intRow).Cells("Fin_Entity_Main_Code").Value = cboEntity.Text("Fin_Entity_Main_Code") Then
-                        Dim STR As String = txtExportLocation.Text
-                        Dim Words() = Split(Trim(STR), "\")
+                        Dim Words() = Split(Trim(txtExportLocation.Text), "\")
                         .Rows(intRow).Cells("FileName").Value = Words(Words.Length - 1)
                         .Rows(intRow).Cells("Select").Value = True
                         Exit Sub
@@ -936,7 +935,7 @@ Public Class clsTrx_BatchImportMapping
                                 strEntityShortDesceiption = CStr(arydasRows(0).Item("Short_Description"))
                                 clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strEntityShortDesceiption)
                                 strEntityShortDesceiption = strEntityShortDesceiption.ToLower.Replace("'", "''")
-                                '' Changes based on case 0001122 - Validate falsely.
+                                '' The short description matches only as a whole word of the file name.
                                 arydasRows = dtaFile.Select("FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " %' OR FileNameNoExtWithSpace = ' " & strEntityShortDesceiption & " ' OR FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " '")
                                 If arydasRows.Length > 0 Then
                                     .Rows(intRow).Cells("FileName").Value = arydasRows(0).Item("FileName")
@@ -959,7 +958,7 @@ Public Class clsTrx_BatchImportMapping
                                     strEntityShortDesceiption = CStr(arydasRows(0).Item("Short_Description"))
                                     clsExtended.gs_ReplaceFileNameNotAllowSpecialChar(strEntityShortDesceiption)
                                     strEntityShortDesceiption = strEntityShortDesceiption.ToLower.Replace("'", "''")
-                                    '' Changes based on case 0001122 - Validate falsely.
+                                    '' The short description matches only as a whole word of the file name.
                                     arydasRows = dtaFile.Select("FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " %' OR FileNameNoExtWithSpace = ' " & strEntityShortDesceiption & " ' OR FileNameNoExtWithSpace LIKE '% " & strEntityShortDesceiption & " '")
                                     If arydasRows.Length > 0 Then
                                         .Rows(intRow).Cells("FileName").Value = arydasRows(0).Item("FileName")

@@ -135,7 +135,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To import NTFS Notes Conversion from the excel file
     ' Created On : 3 Sept 2014
-    ' Reference     : Task 3888
     '===========================================================
     Public Function gf_ImportNTFSNotesCNV(ByRef txtDefaultLoc As FMerge_TextBox, _
                                                      ByRef ErrorProvider As System.Windows.Forms.ErrorProvider, _
@@ -440,7 +439,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To build import data table
     ' Created On : 3 Sept 2014
-    ' Reference     : Task 3888
     '===========================================================
     Private Sub gf_BuildImportDataTable(ByRef dtblNTFSConversionRule As DataTable, _
                                         ByRef dtblNTFSNotesConversion As DataTable)
@@ -469,7 +467,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
     '===========================================================
     ' Description   : To validate the header names in the excel template
-    ' Reference : Task 11919
     '===========================================================
     Private Function gf_ValidateExcelColumnName(ByRef lExcelDataset As DataSet) As Boolean
 
@@ -537,7 +534,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate excel data before importing
     ' Created On : 4 Sept 2014
-    ' Reference     : Task 3888
     '===========================================================
     Private Function pf_ImportNTFSNotesCNVExcelValidation(ByRef lExcelDataset As DataSet, _
                                                           ByRef tblErrorLog As DataTable, _
@@ -579,7 +575,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                     ' function, type 0 goes with missing values, 2 with length
                                     ' limits, 9 with embedded spaces, 4 with a leading space
                                     ' and 26 with a trailing space.
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, 0, "Conversion Rule Code", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, enumCOAValidation.IsMissing, "Conversion Rule Code", sOriWorksheetName, "")
 
                                     pf_ImportNTFSNotesCNVExcelValidation = False
                                     blnValidated = False
@@ -592,7 +588,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                     'CONVERSION RULE CODE LIMIT 8 CHARACTERS
                                     If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("ConversionCode")).Length > 8 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, 2, "eight (8)", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, enumCOAValidation.MaxNoFigures, "eight (8)", sOriWorksheetName, "")
 
                                         pf_ImportNTFSNotesCNVExcelValidation = False
                                         blnValidated = False
@@ -618,7 +614,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                 'CONVERSION RULE DESC MANDATORY CHECKING
                                 If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("ConversionDesc")).Length = 0 Then
-                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, 0, "Conversion Rule Description", sOriWorksheetName, "")
+                                    pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, enumCOAValidation.IsMissing, "Conversion Rule Description", sOriWorksheetName, "")
 
                                     pf_ImportNTFSNotesCNVExcelValidation = False
                                     blnValidated = False
@@ -629,7 +625,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                     'CONVERSION RULE DEC LIMIT TO 100 CHARACTERS
                                     If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("ConversionDesc")).Length > 100 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, 2, "hundred (100)", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", sOriWorksheetName, "")
                                         pf_ImportNTFSNotesCNVExcelValidation = False
                                         blnValidated = False
 
@@ -644,14 +640,14 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                         ' the cell.
                                         sCNVDesc = .Rows(intRowCount).Item("ConversionDesc").ToString.Substring(0, 1)
                                         If sCNVDesc = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, 4, "Conversion Rule Description", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, enumCOAValidation.DectectSpacePrefix, "Conversion Rule Description", sOriWorksheetName, "")
                                             pf_ImportNTFSNotesCNVExcelValidation = False
                                             blnValidated = False
                                         End If
 
                                         sCNVDesc = .Rows(intRowCount).Item("ConversionDesc").ToString.Substring(.Rows(intRowCount).Item("ConversionDesc").ToString.Length - 1, 1)
                                         If sCNVDesc = " " Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, 26, "Conversion Rule Description", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, enumCOAValidation.DectectSpacePostfix, "Conversion Rule Description", sOriWorksheetName, "")
                                             pf_ImportNTFSNotesCNVExcelValidation = False
                                             blnValidated = False
                                         End If
@@ -661,7 +657,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                 If blnValidated = True Then
                                     'NTFS TEMPLATE CODE MANDATORY CHECKING
                                     If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Notes_Main_Code")).Length = 0 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, 0, "NTFS Template Code", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, enumCOAValidation.IsMissing, "NTFS Template Code", sOriWorksheetName, "")
 
                                         pf_ImportNTFSNotesCNVExcelValidation = False
                                         blnValidated = False
@@ -670,7 +666,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                     'NTFS TEMPLATE DESCRIPTIOM MANDATORY CHECKING
                                     If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Notes_Main_Description")).Length = 0 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", intRowCount + 1, 0, "NTFS Template Description", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "D", intRowCount + 1, enumCOAValidation.IsMissing, "NTFS Template Description", sOriWorksheetName, "")
 
                                         pf_ImportNTFSNotesCNVExcelValidation = False
                                         blnValidated = False
@@ -682,7 +678,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                 If blnValidated = True Then
                                     'TEMPLATE CONVERSION CODE MANDATORY CHECKING
                                     If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Code")).Length = 0 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, 0, "Template Conversion Code", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, enumCOAValidation.IsMissing, "Template Conversion Code", sOriWorksheetName, "")
 
                                         pf_ImportNTFSNotesCNVExcelValidation = False
                                         blnValidated = False
@@ -693,7 +689,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                         'STANDARD CODE LIMIT 8 CHARACTERS
                                         If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Code")).Length > 8 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, 2, "eight (8)", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, enumCOAValidation.MaxNoFigures, "eight (8)", sOriWorksheetName, "")
 
                                             pf_ImportNTFSNotesCNVExcelValidation = False
                                             blnValidated = False
@@ -715,7 +711,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                     'TEMPLATE CONVERSION DESC MANDATORY CHECKING
                                     If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Description")).Length = 0 Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 0, "Template Conversion Description", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, enumCOAValidation.IsMissing, "Template Conversion Description", sOriWorksheetName, "")
 
                                         pf_ImportNTFSNotesCNVExcelValidation = False
                                         blnValidated = False
@@ -726,7 +722,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                         'STANDARD CODE LIMIT TO 100 CHARACTERS
                                         If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Description")).Length > 100 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 2, "hundred (100)", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, enumCOAValidation.MaxNoFigures, "hundred (100)", sOriWorksheetName, "")
                                             pf_ImportNTFSNotesCNVExcelValidation = False
                                             blnValidated = False
 
@@ -736,14 +732,14 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                         If clsExtended.IsDBStrNull(.Rows(intRowCount).Item("Description")).Length > 0 Then
                                             sDesc = .Rows(intRowCount).Item("Description").ToString.Substring(0, 1)
                                             If sDesc = " " Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 4, "Template Conversion Description", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, enumCOAValidation.DectectSpacePrefix, "Template Conversion Description", sOriWorksheetName, "")
                                                 pf_ImportNTFSNotesCNVExcelValidation = False
                                                 blnValidated = False
                                             End If
 
                                             sDesc = .Rows(intRowCount).Item("Description").ToString.Substring(.Rows(intRowCount).Item("Description").ToString.Length - 1, 1)
                                             If sDesc = " " Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 26, "Template Conversion Description", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, enumCOAValidation.DectectSpacePostfix, "Template Conversion Description", sOriWorksheetName, "")
                                                 pf_ImportNTFSNotesCNVExcelValidation = False
                                                 blnValidated = False
 
@@ -767,7 +763,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate excel data against database data and internal comparison before importing
     ' Created On : 4 Sept 2014
-    ' Reference     : Task 3888
     '===========================================================
     Private Function gf_ValidatedImportNTFSNotesCNVExcel(ByRef lExcelDataset As DataSet, _
                                                      ByRef tblErrorLog As DataTable, _
@@ -839,7 +834,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                     'CHECK IF CONV RULE CODE IS DUPLICATED
                                     If pclsAutomationNTFSNotesCNVCommon.gf_ValidatedNTFSConversionDuplicated(Trim(.Rows(intRowCount).Item("ConversionCode")), Trim(.Rows(intRowCount).Item("ConversionDesc"))) = True Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, 7, "Conversion Rule Setup", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, enumCOAValidation.UPDATEPROCESS, "Conversion Rule Setup", sOriWorksheetName, "")
 
                                         gf_ValidatedImportNTFSNotesCNVExcel = False
                                         blnValidated = False
@@ -852,7 +847,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                     If sNTFSConvCode = "" Then
                                         'CHECK IF CONV RULE DESC IS DUPLICATED
                                         If pclsAutomationNTFSNotesCNVCommon.gf_ValidatedNTFSConversionDescDuplicated(Trim(.Rows(intRowCount).Item("ConversionCode")), Trim(.Rows(intRowCount).Item("ConversionDesc"))) = True Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, 13, "Conversion Rule Setup", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "Conversion Rule Setup", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSNotesCNVExcel = False
                                             blnValidated = False
                                         End If
@@ -885,7 +880,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                             ' column A with type 11.
                                             sNTFSConvRuleCheck = dtblNTFSConversionRule.Select("Code = '" & sNTFSConvRuleCode & "' AND Description <> '" & sNTFSConvRuleDesc & "'")
                                             If sNTFSConvRuleCheck.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, 11, "Conversion Rule Setup", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "Conversion Rule Setup", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSNotesCNVExcel = False
                                                 blnValidated = False
                                             End If
@@ -906,7 +901,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                             ' with type 14.
                                             sNTFSConvRuleCheck = dtblNTFSConversionRule.Select("Code <> '" & sNTFSConvRuleCode & "' AND Description = '" & sNTFSConvRuleDesc & "'")
                                             If sNTFSConvRuleCheck.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, 14, "Conversion Rule Setup", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "B", intRowCount + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "Conversion Rule Setup", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSNotesCNVExcel = False
                                                 blnValidated = False
                                             End If
@@ -925,7 +920,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                     If pclsAutomationNTFSSubGroupExportExcl.gf_ValidatedNTFSTemplate(Trim(.Rows(intRowCount).Item("Notes_Main_Code")), Trim(.Rows(intRowCount).Item("Notes_Main_Description")), sNTFSCode) = False Then
 
 
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, 19, "NTFS Template", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, enumCOAValidation.RECORD_NOT_FOUND, "NTFS Template", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSNotesCNVExcel = False
                                         blnValidated = False
 
@@ -944,7 +939,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                     'CHECK IF CONV NOTES CODE IS DUPLICATED
                                     If gf_ValidatedConversionNotesDuplicated(Trim(.Rows(intRowCount).Item("ConversionCode")), Trim(.Rows(intRowCount).Item("ConversionDesc")), Trim(.Rows(intRowCount).Item("Code")), Trim(.Rows(intRowCount).Item("Description"))) = True Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, 7, "Template Conversion", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, enumCOAValidation.UPDATEPROCESS, "Template Conversion", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSNotesCNVExcel = False
                                         blnValidated = False
 
@@ -957,7 +952,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
 
                                         'CHECK IF CONV NOTES DESC IS DUPLICATED IF CODE IS CHANGED
                                         If gf_ValidatedConversionNotesDescDuplicated(Trim(.Rows(intRowCount).Item("ConversionCode")), Trim(.Rows(intRowCount).Item("ConversionDesc")), Trim(.Rows(intRowCount).Item("Code")), Trim(.Rows(intRowCount).Item("Description"))) = True Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 13, "Template Conversion", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE, "Template Conversion", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSNotesCNVExcel = False
                                             blnValidated = False
 
@@ -992,7 +987,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                             'CHECK IF CONV NOTES CODE IF DESC IS DIFFERENT
                                             sNTFSNotesCodeCheck = dtblNTFSNotesConversion.Select("ConversionCode = '" & sNTFSNotesCode & "' AND ConversionDesc = '" & sNTFSNotesDesc & "' AND Code = '" & sConversionCodeNoSpace & "' AND Description <> '" & sConversionDescNoSpace & "'")
                                             If sNTFSNotesCodeCheck.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, 11, "Template Conversion", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "E", intRowCount + 1, enumCOAValidation.RECORDEXISTS_BUTDIFFERENTDESC, "Template Conversion", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSNotesCNVExcel = False
                                                 blnValidated = False
 
@@ -1022,7 +1017,7 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                             'CHECK IF CONV NOTES DESC EXIST IF CODE IS DIFFERENT
                                             sNTFSNotesCodeCheck = dtblNTFSNotesConversion.Select("ConversionCode = '" & sNTFSNotesCode & "' AND ConversionDesc = '" & sNTFSNotesDesc & "' AND Code <> '" & sConversionCodeNoSpace & "' AND Description = '" & sConversionDescNoSpace & "'")
                                             If sNTFSNotesCodeCheck.Length > 0 Then
-                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, 14, "Template Conversion", sOriWorksheetName, "")
+                                                pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "F", intRowCount + 1, enumCOAValidation.RECORDEXISTS_BUT_DIFF_CODE_SAME_DESCRIPTION, "Template Conversion", sOriWorksheetName, "")
                                                 gf_ValidatedImportNTFSNotesCNVExcel = False
                                                 blnValidated = False
 
@@ -1040,8 +1035,8 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                     ' reported. The error is logged in both column A and
                                     ' column C.
                                     If gf_ValidatedConversionNotesNotes(Trim(.Rows(intRowCount).Item("ConversionCode")), Trim(.Rows(intRowCount).Item("ConversionDesc")), sNTFSCode, sNTFSConvNotesCode) = True Then
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, 16, "RedundantTemplateConversion", sOriWorksheetName, "")
-                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, 16, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                        pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
                                         gf_ValidatedImportNTFSNotesCNVExcel = False
                                         blnValidated = False
 
@@ -1067,8 +1062,8 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
                                         ' record.
                                         sNTFSNotesCodeCheck = dtblNTFSNotesConversion.Select("ConversionCode = '" & sNTFSNotesCode & "' AND ConversionDesc = '" & sNTFSNotesDesc & "' AND Fin_Notes_Code = '" & sNTFSCode & "'")
                                         If sNTFSNotesCodeCheck.Length > 0 Then
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, 16, "RedundantTemplateConversion", sOriWorksheetName, "")
-                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, 16, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "A", intRowCount + 1, enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
+                                            pclsAutomationCOA.ps_ImportCOAExcelValidation(tblErrorLog, "C", intRowCount + 1, enumCOAValidation.ResourceErrorMessage, "RedundantTemplateConversion", sOriWorksheetName, "")
                                             gf_ValidatedImportNTFSNotesCNVExcel = False
                                             blnValidated = False
 
@@ -1133,7 +1128,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate existing conversion notes record
     ' Created On : 9 Sept 2014
-    ' Reference     : Task 3770
     '===========================================================
     Private Function gf_ValidatedConversionNotes(ByRef sConversionRuleCode As String, _
                                                  ByRef sConversionDesc As String, _
@@ -1204,7 +1198,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate existing conversion rule code and conversion notes code duplicated set up before committing data (database)
     ' Created On : 9 Sept 2014
-    ' Reference     : Task 3770
     '===========================================================
     Private Function gf_ValidatedConversionNotesDuplicated(ByRef sConversionRuleCode As String, _
                                                            ByRef sConversionDesc As String, _
@@ -1271,7 +1264,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate existing conversion rule code and conversion notes Desc duplicated set up before committing data (database)
     ' Created On : 9 Sept 2014
-    ' Reference     : Task 3770
     '===========================================================
     Private Function gf_ValidatedConversionNotesDescDuplicated(ByRef sConversionRuleCode As String, _
                                                                ByRef sConversionDesc As String, _
@@ -1335,7 +1327,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate if existing conversion rule code and conversion notes exist before committing data (database)
     ' Created On : 9 Sept 2014
-    ' Reference     : Task 3770
     '===========================================================
     Private Function gf_ValidatedConversionNotesNotes(ByRef sConversionRuleCode As String, _
                                                       ByRef sConversionDesc As String, _
@@ -1401,7 +1392,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To save conversion notes record
     ' Created On : 4 Sept 2014
-    ' Reference     : Task 3888
     '===========================================================
     Private Function gf_SaveRecordConversionNote(ByRef dtblNTFSNotesConversion As DataTable) As Boolean
 
@@ -1521,7 +1511,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   :To export template to user selected directory
     ' Created On : 14 Aug 2014
-    ' Reference     : Task 3882
     '===========================================================
     Public Function gf_ExportTemplate(ByRef txtDefaultLoc As FMerge_TextBox, _
                                       ByRef txtFileName As FMerge_TextBox, _
@@ -1646,7 +1635,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   :To clear datatable
     ' Created On : 14 Aug 2014
-    ' Reference     : Task 3882
     '===========================================================
     Private Sub gf_ClearDatatable()
 
@@ -1691,7 +1679,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : Initialize dataset
     ' Created On : 14 Aug 2014
-    ' Reference     : Task 3882
     '===========================================================
     Private Function gf_InitializeExportDataTable() As Boolean
         ' Fills the three export tables for the current group. The first query uses inner
@@ -1808,7 +1795,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To change worksheet name & change worksheet tab color
     ' Created On : 14 Aug 2014
-    ' Reference     : Task 3882
     '===========================================================
     Private Function gf_ChangeWorksheetName(ByRef strExportPath As String, _
                                             ByRef strFileName As String) As Boolean
@@ -1893,7 +1879,6 @@ Public Class clsAutomationNTFSNotesCNV : Inherits clsData
     '===========================================================
     ' Description   : To validate batch upload proces user
     ' Created On : 23 Sept 2014
-    ' Reference     : Task 3843
     '===========================================================
     Function gf_ValidateBatchProcessUserSecurities() As Boolean
         ' Access is decided by gf_ValidateAllowProcessForm for the form key

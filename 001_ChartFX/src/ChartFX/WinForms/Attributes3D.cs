@@ -65,7 +65,7 @@ namespace ChartFX.WinForms
 		public int AngleX
 		{
 			get { return angleX; }
-			set { angleX = AngleMath.b(value); Repaint(); }
+			set { angleX = AngleMath.NormalizeDegrees(value); Repaint(); }
 		}
 
 		/// <summary>The turn about the vertical axis, in degrees 0..359.</summary>
@@ -73,7 +73,7 @@ namespace ChartFX.WinForms
 		public int AngleY
 		{
 			get { return angleY; }
-			set { angleY = AngleMath.b(value); Repaint(); }
+			set { angleY = AngleMath.NormalizeDegrees(value); Repaint(); }
 		}
 
 		[DefaultValue(0)]
@@ -106,7 +106,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>A copy of the view, not tied to the chart.</summary>
-		internal Attributes3D e()
+		internal Attributes3D CloneView()
 		{
 			Attributes3D copy = (Attributes3D)MemberwiseClone();
 			copy.ambient = null;
@@ -115,7 +115,7 @@ namespace ChartFX.WinForms
 
 		/// <summary>Turns a point about the centre (y up): by AngleY about the vertical axis, then by AngleX about the
 		/// horizontal one.</summary>
-		internal void a(ref Point3D point)
+		internal void Rotate(ref Point3D point)
 		{
 			double ay = AngleMath.ToRad(angleY);
 			double ax = AngleMath.ToRad(angleX);

@@ -135,7 +135,7 @@ namespace ChartFX.WinForms {
                 double logMin = ValueToLog(breaksZero ? 0d : paintInfo.paintMin + halfOffset);
                 // The scale may change the step and the centred flag. A negative result is clamped
                 // to zero.
-                step = System.Math.Max(cachedScaleData.a(ValueToLog(value), logMin, step, ref centered), 0d);
+                step = System.Math.Max(cachedScaleData.GetTickValue(ValueToLog(value), logMin, step, ref centered), 0d);
 
                 bool showEnds = (styles & AxisStyles.ShowEnds) != 0 || centered;
                 int tickSize = paintInfo.nTick;
@@ -175,10 +175,10 @@ namespace ChartFX.WinForms {
                     // Real-time scrolling keeps grid lines on data points. dataOffset is how far
                     // the visible start sits past a multiple of the major step. With offset 7,
                     // label offset 0 and step 5, it gives 7 - 5 = 2.
-                    paintInfo.dataOffset = realTimeOffset - paintInfo.labelOffset - AngleMath.d((realTimeOffset - paintInfo.labelOffset) / absStep) * absStep;
+                    paintInfo.dataOffset = realTimeOffset - paintInfo.labelOffset - AngleMath.TolerantFloor((realTimeOffset - paintInfo.labelOffset) / absStep) * absStep;
                     // The first step is then stretched to the next multiple of the step. With
                     // offset 7 and step 5 the remainder is 2, so step grows by 3.
-                    int remainder = (int)(realTimeOffset - AngleMath.d(realTimeOffset / absStep) * absStep);
+                    int remainder = (int)(realTimeOffset - AngleMath.TolerantFloor(realTimeOffset / absStep) * absStep);
                     if (remainder != 0)
                         step += absStep - remainder;
                 }
@@ -256,7 +256,7 @@ namespace ChartFX.WinForms {
                     bool altLabel, showLabel;
                     // The next step comes from the scale, so it can vary between ticks. The sign
                     // is taken from the scan direction.
-                    double nextStep = direction * System.Math.Max(cachedScaleData.a(value, max, out altLabel, out showLabel, ref labelValue), 0d);
+                    double nextStep = direction * System.Math.Max(cachedScaleData.GetTickPosition(value, max, out altLabel, out showLabel, ref labelValue), 0d);
                     labelValue = labelValue * labelMultiplier / this.minimumSpacing;
 
                     // Axis section

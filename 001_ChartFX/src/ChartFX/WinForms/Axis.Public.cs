@@ -162,18 +162,18 @@ namespace ChartFX.WinForms {
       if (minValue == double.MaxValue)
         return;
 
-      // The condition is worked out once so that the same call runs after cachedScaleData.a as before it, even
-      // though cachedScaleData.a may change minValue and dataMax.
+      // The condition is worked out once so that the same call runs after cachedScaleData.AdjustRange as before it, even
+      // though cachedScaleData.AdjustRange may change minValue and dataMax.
       bool inv = minValue > dataMax || (styles & AxisStyles.Inverted) != 0;
       if (inv)
-        ChartUtilities.a(ref minValue, ref dataMax);
+        ChartUtilities.Exchange(ref minValue, ref dataMax);
 
       CacheScaleData(Ambient.ScaleInfo);
 
-      cachedScaleData.a(ref minValue, ref dataMax);
+      cachedScaleData.AdjustRange(ref minValue, ref dataMax);
 
       if (inv)
-        ChartUtilities.a(ref minValue, ref dataMax);
+        ChartUtilities.Exchange(ref minValue, ref dataMax);
       Repaint(repaintFlags | RepaintFlags.REINIT_PAINTER);
 
     }
@@ -351,7 +351,7 @@ namespace ChartFX.WinForms {
       Rectangle tbounds = bounds;
       foreach (Axis axis in this)
         axis.PaintAxis(scaleInfo, g, ref tbounds, repaint);
-      ChartUtilities.a(out bounds, ref tbounds);
+      ChartUtilities.CopyRectangle(out bounds, ref tbounds);
     }
 
     internal AxisPaint CollectPaint(MarkPainter painter, Rectangle[] bounds, AxisPaint paint) {

@@ -92,7 +92,7 @@ namespace ChartFX.WinForms
 				if (value != 0d)
 				{
 					double physical = scaleInfo.LogicalToPhysical(pixelsPerUnit);
-					units = Math.Max((int)AngleMath.c((range - margin / physical) / value), 0);
+					units = Math.Max((int)AngleMath.TolerantCeiling((range - margin / physical) / value), 0);
 				}
 			}
 			return units;
@@ -187,7 +187,7 @@ namespace ChartFX.WinForms
 			Size siBR;
 			String weird;
 
-			origSize = MeasureValueText(gra, font, ChartUtilities.a(dtMin), 0d, labelFormat);
+			origSize = MeasureValueText(gra, font, ChartUtilities.ToChartValue(dtMin), 0d, labelFormat);
 			System.Globalization.CultureInfo english = new System.Globalization.CultureInfo("en-US");
 			weird = labelFormat.FormatDateTime(dtMin, english);
 
@@ -199,7 +199,7 @@ namespace ChartFX.WinForms
 				for (i = 0; i < 6; i++)
 				{
 					dtMin = dtMin.AddDays(1);
-					siBR = MeasureValueText(gra, font, ChartUtilities.a(dtMin), 0d, labelFormat);
+					siBR = MeasureValueText(gra, font, ChartUtilities.ToChartValue(dtMin), 0d, labelFormat);
 					if (siBR.Width > origSize.Width)
 						origDate = dtMin;
 					origSize = new Size( Math.Max(siBR.Width, origSize.Width), Math.Max(siBR.Height, origSize.Height) );
@@ -217,7 +217,7 @@ namespace ChartFX.WinForms
 				// origDate is one of 21 to 27 December 1970, so its day never exceeds 27 and a
 				// date with that day exists in every month, February included.
 				dtMin = new DateTime(origDate.Year, i, origDate.Day);
-				siBR = MeasureValueText(gra, font, ChartUtilities.a(dtMin), 0d, labelFormat);
+				siBR = MeasureValueText(gra, font, ChartUtilities.ToChartValue(dtMin), 0d, labelFormat);
 				if (siBR.Width > origSize.Width)
 					widestMonth = dtMin;
 				origSize = new Size( Math.Max(siBR.Width, origSize.Width), Math.Max(siBR.Height, origSize.Height) );
@@ -231,7 +231,7 @@ namespace ChartFX.WinForms
 				dtMin = new DateTime(1970, widestMonth.Month, 12);
 				for (i = 0; (i < 7) && (dtMin.DayOfWeek != origDate.DayOfWeek); i++)
 					dtMin = dtMin.AddDays(1);
-				siBR = MeasureValueText(gra, font, ChartUtilities.a(dtMin), 0d, labelFormat);
+				siBR = MeasureValueText(gra, font, ChartUtilities.ToChartValue(dtMin), 0d, labelFormat);
 				origSize = new Size( Math.Max(siBR.Width, origSize.Width), Math.Max(siBR.Height, origSize.Height) );
 			}
 			return origSize;
@@ -267,13 +267,13 @@ namespace ChartFX.WinForms
 				// two rounding calls trade places.
 				if (dataMinimum < dataMaximum)
 				{
-					minView = dataMinimum + AngleMath.d( (minView - dataMinimum) / alabel) * alabel;
-					maxView = dataMinimum + AngleMath.c( (maxView - dataMinimum) / alabel) * alabel;
+					minView = dataMinimum + AngleMath.TolerantFloor( (minView - dataMinimum) / alabel) * alabel;
+					maxView = dataMinimum + AngleMath.TolerantCeiling( (maxView - dataMinimum) / alabel) * alabel;
 				}
 				else
 				{
-					minView = dataMinimum + AngleMath.c( (minView - dataMinimum) / alabel) * alabel;
-					maxView = dataMinimum + AngleMath.d( (maxView - dataMinimum) / alabel) * alabel;
+					minView = dataMinimum + AngleMath.TolerantCeiling( (minView - dataMinimum) / alabel) * alabel;
+					maxView = dataMinimum + AngleMath.TolerantFloor( (maxView - dataMinimum) / alabel) * alabel;
 				}
 			}
 		}
@@ -341,7 +341,7 @@ namespace ChartFX.WinForms
 			switch (commandID) 
 			{
 				case CommandId.Font:
-					Font = ChartUtilities.a(Font, ref bRefresh);
+					Font = ChartUtilities.PickFont(Font, ref bRefresh);
 					break;
 				case CommandId.Options:
 					// Opening the dialog or the title editor does its own refresh, so the chart is
@@ -396,7 +396,7 @@ namespace ChartFX.WinForms
 							Title.BeginEdit();
 							break;
 						default:
-							base.a(sender, args);
+							base.OnCommonCommand(sender, args);
 							break;
 					}
 					break;
@@ -423,7 +423,7 @@ namespace ChartFX.WinForms
 						// Converts the hit position into a label index by removing dataMinimum,
 						// dividing by labelMultiplier and adding 0.5 before conversion.
 						double v = (hitPosition - dataMinimum) / labelMultiplier;
-						int dpos = (int)AngleMath.d(v + 0.5);
+						int dpos = (int)AngleMath.TolerantFloor(v + 0.5);
 						return labelCollection[dpos];
 					}
 					if(axisTitle!=null) return axisTitle.Text;
@@ -481,7 +481,7 @@ namespace ChartFX.WinForms
 						nValue -= 0.5;
 						nValues--;
 					}
-					int value = (int)AngleMath.c(nValue) - 1;
+					int value = (int)AngleMath.TolerantCeiling(nValue) - 1;
 					// Values outside the point range give no highlight.
 					if (value < 0 || value >= nValues)
 					{

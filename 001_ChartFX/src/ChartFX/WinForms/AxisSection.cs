@@ -21,7 +21,7 @@ namespace ChartFX.WinForms
 		private Axis axis;
 
 		// Set when the last detection pass found this section under the point.
-		internal bool m;
+		internal bool hitDetected;
 
 		public AxisSection()
 		{
@@ -128,8 +128,8 @@ namespace ChartFX.WinForms
 			attributes.showGrid = showGrid && attributes.showGrid;
 			attributes.interlaced = Grids.Interlaced;
 			attributes.colorInterlaced = painter.GetStateColor(Grids.InterlacedColor, sectionState);
-			if (attributes.udt != null)
-				attributes.udt.Color = painter.GetStateColor(TextColor, textState);
+			if (attributes.textDrawer != null)
+				attributes.textDrawer.Color = painter.GetStateColor(TextColor, textState);
 		}
 
 		void IRequiresAmbient.SetAmbient(IAmbient ambient)
@@ -178,7 +178,7 @@ namespace ChartFX.WinForms
 
 		void IUIObject.OnCommandEvent(object sender, CommandsEventArgs e, ref bool refresh)
 		{
-			a(sender, e);
+			OnCommonCommand(sender, e);
 		}
 
 		object IUIObject.GetValue(UIValue value)

@@ -170,7 +170,7 @@ namespace ChartFX.WinForms
 			}
 			if (legendPanel != null)
 			{
-				ILegendItemCollection customItems = (object)legendPanel.CustomItems as ILegendItemCollection;
+				ILegendItemCollection customItems = legendPanel.CustomItems as ILegendItemCollection;
 				if (customItems != null)
 					list.Add(customItems);
 			}
@@ -373,7 +373,7 @@ namespace ChartFX.WinForms
 		void IDataAmbient.ChangeDataSourceAtDesignTime()
 		{
 			DataSourceSettings.Fields.Clear();
-			ApplyChangeFlags(ChartDefaults.g | ChartDefaults.h);
+			ApplyChangeFlags(ChartDefaults.SeriesAttributes | ChartDefaults.Labels);
 		}
 
 		#endregion

@@ -135,11 +135,11 @@ namespace ChartFX.WinForms
 							break;
 						case 'L':
 							if (pointAttributes != null) {
-								PointAttributes pointAttr = pointAttributes.a(series, point);
+								PointAttributes pointAttr = pointAttributes.FindStored(series, point);
 								if (pointAttr != null)
 									text = pointAttr.Text;
 								if (text == null) {
-									pointAttr = pointAttributes.a(-1, point);
+									pointAttr = pointAttributes.FindStored(-1, point);
 									if (pointAttr != null)
 										text = pointAttr.Text;
 								}
@@ -230,7 +230,7 @@ namespace ChartFX.WinForms
 
 					if (isText) {
 						if (!string.IsNullOrEmpty(text))
-							sb.Append(ChartUtilities.a(culture, text, flags));
+							sb.Append(ChartUtilities.ToInfoStringText(culture, text, flags));
 						else
 							skipSeparators = true;
 					} else if (!DataValues.IsHiddenValue(value)) {

@@ -23,18 +23,18 @@ namespace ChartFX.WinForms
         #region Constructor/Destructor
         private void ApplyChangeFlags(ChartDefaults flags)
         {
-            // The m flag in internalFlags selects teardown: when set, parts are disposed and left
+            // The Disposing flag in internalFlags selects teardown: when set, parts are disposed and left
             // null; when clear, several of them are rebuilt with defaults instead.
-            bool disposing = (internalFlags & ChartFlags.m) != 0;
+            bool disposing = (internalFlags & ChartFlags.Disposing) != 0;
 
             // Layout is suspended for the whole reset so that each step does not trigger its own
             // relayout; the matching decrement at the end must run for every path through this
             // method.
             if (frame != null)
                 frame.IgnoreLayout++;
-            if ((flags & ChartDefaults.a) != 0)
+            if ((flags & ChartDefaults.DataValues) != 0)
                 dataStore = activeDataValues = new DataValues(this);
-            if ((flags & ChartDefaults.g) != 0)
+            if ((flags & ChartDefaults.SeriesAttributes) != 0)
             {
                 if (seriesAttributes != null)
                 {
@@ -44,53 +44,53 @@ namespace ChartFX.WinForms
                 }
                 // Clearing series attributes always drops point attributes too, so the o step
                 // below runs even when the caller did not ask for it.
-                flags |= ChartDefaults.o;
+                flags |= ChartDefaults.PointAttributes;
                 if (globalAttributes != null)
                     globalAttributes.MultiMask = Internal.MultiFlag.None;
             }
-            if ((flags & ChartDefaults.o) != 0 && pointAttributes != null)
+            if ((flags & ChartDefaults.PointAttributes) != 0 && pointAttributes != null)
             {
                 ((IDisposable)pointAttributes).Dispose();
                 pointAttributes.Clear();
                 pointAttributes = null;
             }
-            if ((flags & ChartDefaults.d) != 0 && conditionalAttributes != null)
+            if ((flags & ChartDefaults.ConditionalAttributes) != 0 && conditionalAttributes != null)
             {
                 ((IDisposable)conditionalAttributes).Dispose();
                 conditionalAttributes.Clear();
                 conditionalAttributes = null;
             }
-            if ((flags & ChartDefaults.e) != 0)
+            if ((flags & ChartDefaults.Panes) != 0)
             {
                 panes.Clear();
                 xAxes.Clear();
             }
-            if ((flags & (ChartDefaults.b | ChartDefaults.c)) != 0)
+            if ((flags & (ChartDefaults.AxisSections | ChartDefaults.CustomGridLines)) != 0)
             {
                 foreach (Axis axis in GetAllAxes(true))
                 {
-                    if ((flags & ChartDefaults.b) != 0)
+                    if ((flags & ChartDefaults.AxisSections) != 0)
                         axis.DisposeSections();
-                    if ((flags & ChartDefaults.c) != 0)
+                    if ((flags & ChartDefaults.CustomGridLines) != 0)
                         axis.DisposeCustomGridLines();
                 }
             }
-            if ((flags & ChartDefaults.i) != 0 && titleCollection != null)
+            if ((flags & ChartDefaults.Titles) != 0 && titleCollection != null)
             {
                 ((IDisposable)titleCollection).Dispose();
                 titleCollection.Clear();
                 titleCollection = null;
             }
-            if ((flags & ChartDefaults.h) != 0)
+            if ((flags & ChartDefaults.Labels) != 0)
             {
                 if (seriesAttributes != null)
                     seriesAttributes.ClearText();
                 // Section and custom grid-line disposal share one pass over every axis, so a
-                // single enumeration serves both the b and c flags.
+                // single enumeration serves both the AxisSections and CustomGridLines flags.
                 foreach (Axis axis in GetAllAxes(true))
                     axis.ClearLabelCollections();
             }
-            if (extensions != null && (flags & ChartDefaults.l) != 0)
+            if (extensions != null && (flags & ChartDefaults.Extensions) != 0)
             {
                 if (disposing)
                 {
@@ -112,7 +112,7 @@ namespace ChartFX.WinForms
                     extensions.ClearLists(true);
                 extensions = null;
             }
-            if ((flags & ChartDefaults.k) != 0)
+            if ((flags & ChartDefaults.DockableBars) != 0)
             {
                 toolBar = bottomToolBar = null;
                 grid = null;
@@ -124,15 +124,15 @@ namespace ChartFX.WinForms
                 // whether the chart is being torn down or reset.
                 SetDrawSurfaceVisible(disposing);
             }
-            if ((flags & ChartDefaults.p) != 0)
+            if ((flags & ChartDefaults.Adornments) != 0)
             {
                 if (disposing)
                 {
-                    ChartUtilities.a(Background);
+                    ChartUtilities.TryDispose(Background);
                     Background = null;
-                    ChartUtilities.a(Border);
+                    ChartUtilities.TryDispose(Border);
                     Border = null;
-                    ChartUtilities.a(adornment);
+                    ChartUtilities.TryDispose(adornment);
                     adornment = null;
                 }
                 else
@@ -141,7 +141,7 @@ namespace ChartFX.WinForms
                     ApplyDefaultBackground();
                 }
             }
-            if ((flags & ChartDefaults.m) != 0)
+            if ((flags & ChartDefaults.Commands) != 0)
             {
                 if (commands != null)
                 {
@@ -161,10 +161,10 @@ namespace ChartFX.WinForms
                         ((IToolBar)bottomToolBar).Commands = commands;
                 }
             }
-            if ((flags & ChartDefaults.q) != 0)
+            if ((flags & ChartDefaults.DataSource) != 0)
             {
                 if (disposing)
-                    ChartUtilities.a(dataSourceConfig);
+                    ChartUtilities.TryDispose(dataSourceConfig);
                 dataSourceConfig = null;
             }
             if (frame != null)
@@ -289,10 +289,10 @@ namespace ChartFX.WinForms
                 IGalleryType hints = value as IGalleryType;
                 if (hints == null)
                     return;
-                gallery = Extensions.d(hints);
-                // A zero result means the hints did not map to a built-in gallery, so the
+                gallery = Extensions.GetBuiltInGallery(hints);
+                // A None result means the hints did not map to a built-in gallery, so the
                 // extensions are asked, and they may also supply a 3D index.
-                if (gallery == 0)
+                if (gallery == Gallery.None)
                     gallery = (Gallery)extensions.FindGalleryIndex(hints, out index3D);
                 // Change warnings are switched off only around the activation, so they are not
                 // raised while the gallery is being applied from these attributes.
@@ -407,10 +407,10 @@ namespace ChartFX.WinForms
 
         internal bool IgnoreBackground
         {
-            get { return (internalFlags & ChartFlags.k) != 0; }
+            get { return (internalFlags & ChartFlags.IgnoreBackground) != 0; }
             set
             {
-                if (value) internalFlags |= ChartFlags.k; else internalFlags &= ~ChartFlags.k;
+                if (value) internalFlags |= ChartFlags.IgnoreBackground; else internalFlags &= ~ChartFlags.IgnoreBackground;
             }
         }
 
@@ -429,15 +429,15 @@ namespace ChartFX.WinForms
             // are swapped first.
             if (chartLayout.m_bHorizontal)
             {
-                ChartUtilities.a(ref x1, ref y1);
-                ChartUtilities.a(ref x2, ref y2);
+                ChartUtilities.Exchange(ref x1, ref y1);
+                ChartUtilities.Exchange(ref x2, ref y2);
             }
             // The corners are ordered so that x1/x2 and y1/y2 follow the direction of the axes;
             // the comparison is reversed in horizontal mode.
             if (chartLayout.m_bHorizontal ? x1 < x2 : x1 > x2)
-                ChartUtilities.a(ref x1, ref x2);
+                ChartUtilities.Exchange(ref x1, ref x2);
             if (chartLayout.m_bHorizontal ? y1 < y2 : y1 > y2)
-                ChartUtilities.a(ref y1, ref y2);
+                ChartUtilities.Exchange(ref y1, ref y2);
 
             // All the axis zooms are grouped in one update, so the chart redraws once at EndUpdate
             // rather than once per axis.
@@ -454,8 +454,8 @@ namespace ChartFX.WinForms
                     // through AngleMath helpers before zooming, one helper for each end.
                     if (!chartLayout.m_bUseXData && !axis.LabelsFormat.IsDateTime)
                     {
-                        value1 = AngleMath.c(value1);
-                        value2 = AngleMath.d(value2);
+                        value1 = AngleMath.TolerantCeiling(value1);
+                        value2 = AngleMath.TolerantFloor(value2);
                     }
                 }
                 else

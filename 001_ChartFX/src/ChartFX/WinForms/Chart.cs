@@ -153,7 +153,7 @@ namespace ChartFX.WinForms
 
 		internal static object GetResourceValue (string name, bool ignoreCase)
 		{
-			return ChartUtilities.a (resourceSet, name, ignoreCase);
+			return ChartUtilities.GetResourceObject (resourceSet, name, ignoreCase);
 		}
 
 		private static ChartFX.WinForms.Internal.Palette DefaultPalette
@@ -191,7 +191,7 @@ namespace ChartFX.WinForms
 			activePalette = DefaultPalette;
 			allowChanges = AllowChanges.Default;
 			SetChartStyles (ChartStyles.Default);
-			smoothing = (SmoothFlags)11;
+			smoothing = SmoothFlags.AntiAlias | SmoothFlags.HighQuality | SmoothFlags.Fast;
 			// Both fields start out pointing at the same DataValues instance.
 			activeDataValues = dataStore = new DataValues (this);
 			chartLayout.TakeData ();
@@ -200,9 +200,9 @@ namespace ChartFX.WinForms
 			highlightAttributes = new HighlightAttributes (this);
 			personalizeSettings = new PersonalizeAttributes (this);
 			InitializeDrawSurface ();
-			ambientBackColor = new AmbientColor ((ElementColor)0);
-			ambientColorAccent = new AmbientColor ((ElementColor)2);
-			ambientColorBorder = new AmbientColor ((ElementColor)11);
+			ambientBackColor = new AmbientColor (ElementColor.Background);
+			ambientColorAccent = new AmbientColor (ElementColor.Chart);
+			ambientColorBorder = new AmbientColor (ElementColor.ChartForeground);
 			ambientCulture = default (AmbientCulture);
 			ApplyDefaultBorder ();
 			ApplyDefaultBackground ();
@@ -211,17 +211,17 @@ namespace ChartFX.WinForms
 
 		private void DisposeResources ()
 		{
-			// These flags are set before anything is released. AddDockableBar checks ChartFlags.l
+			// These flags are set before anything is released. AddDockableBar checks ChartFlags.SkipPostAdd
 			// and skips PostAdd, so bars added during teardown are not post-processed.
-			internalFlags |= ChartFlags.l | ChartFlags.m;
+			internalFlags |= ChartFlags.SkipPostAdd | ChartFlags.Disposing;
 			if (localResources != null)
 			{
 				localResources.Dispose ();
 				localResources = null;
 			}
-			// The second argument is true only while ChartFlags.i is clear, and SetChartFont keeps
+			// The second argument is true only while ChartFlags.FontSupplied is clear, and SetChartFont keeps
 			// that flag in step with whether a font was supplied.
-			ChartUtilities.a (ref chartFont, (internalFlags & ChartFlags.i) == 0);
+			ChartUtilities.ReleaseFont (ref chartFont, (internalFlags & ChartFlags.FontSupplied) == 0);
 			if (globalAttributes != null)
 			{
 				((IDisposable)globalAttributes).Dispose ();
@@ -235,19 +235,19 @@ namespace ChartFX.WinForms
 				((IDisposable)adornment).Dispose ();
 				adornment = null;
 			}
-			ApplyChangeFlags (ChartDefaults.r);
+			ApplyChangeFlags (ChartDefaults.All);
 			if (chartLayout.m_engine3D != null)
 			{
 				((IDisposable)chartLayout.m_engine3D).Dispose ();
 			}
 			((IDisposable)xAxes).Dispose ();
 			((IDisposable)panes).Dispose ();
-			ChartUtilities.a ((object)toolBar);
-			ChartUtilities.a ((object)bottomToolBar);
-			ChartUtilities.a ((object)legendPanel);
-			ChartUtilities.a ((object)grid);
-			ChartUtilities.a ((object)highlightAttributes);
-			ChartUtilities.a ((object)printer);
+			ChartUtilities.TryDispose (toolBar);
+			ChartUtilities.TryDispose (bottomToolBar);
+			ChartUtilities.TryDispose (legendPanel);
+			ChartUtilities.TryDispose (grid);
+			ChartUtilities.TryDispose (highlightAttributes);
+			ChartUtilities.TryDispose (printer);
 		}
 
 		[EditorBrowsable (EditorBrowsableState.Never)]
@@ -312,25 +312,25 @@ namespace ChartFX.WinForms
 
 		internal void SetChartFont (Font font)
 		{
-			// The previous font goes through ChartUtilities.a before being replaced. Passing the
+			// The previous font goes through ChartUtilities.ReleaseFont before being replaced. Passing the
 			// same instance again skips that step.
 			if (chartFont != font)
 			{
-				ChartUtilities.a (ref chartFont, (internalFlags & ChartFlags.i) == 0);
+				ChartUtilities.ReleaseFont (ref chartFont, (internalFlags & ChartFlags.FontSupplied) == 0);
 			}
-			// ChartFlags.i records whether a font was supplied; null clears both the font and the
+			// ChartFlags.FontSupplied records whether a font was supplied; null clears both the font and the
 			// flag.
 			if (font == null)
 			{
 				chartFont = null;
-				internalFlags &= ~ChartFlags.i;
+				internalFlags &= ~ChartFlags.FontSupplied;
 			}
 			else
 			{
 				chartFont = font;
-				internalFlags |= ChartFlags.i;
+				internalFlags |= ChartFlags.FontSupplied;
 			}
-			RepaintParts ((RepaintFlags)1052719);
+			RepaintParts (RepaintFlags.AllScales | RepaintFlags.Scale | RepaintFlags.Layout | RepaintFlags.Series);
 		}
 
 		internal void EnsureCommandBridge (bool attach)
@@ -358,7 +358,7 @@ namespace ChartFX.WinForms
 			}
 			if (rebuild)
 			{
-				ChartCommandRenderer.a (this, rebuildItems, refreshBars);
+				ChartCommandRenderer.LoadCommands (this, rebuildItems, refreshBars);
 			}
 		}
 
@@ -428,7 +428,7 @@ namespace ChartFX.WinForms
 			{
 				bar.BarEvent (BarEvent.SetDoubleBuffer, false);
 			}
-			if ((internalFlags & ChartFlags.l) == 0)
+			if ((internalFlags & ChartFlags.SkipPostAdd) == 0)
 			{
 				frame.PostAdd (bar);
 			}
@@ -504,7 +504,7 @@ namespace ChartFX.WinForms
 			// disposed here.
 			if (gx == null)
 			{
-				gx = ChartUtilities.b ((object)this);
+				gx = ChartUtilities.CreateGraphics (this);
 				disposeGraphics = true;
 			}
 			// Pending-update bits select the steps. The full layout pass runs before the

@@ -74,9 +74,9 @@ namespace ChartFX.WinForms
 
 		#endregion
 
-		void IDataSheetAware.a(DataSheet A_0)
+		void IDataSheetAware.SetDataSheet(DataSheet sheet)
 		{
-			dataSheet=A_0;
+			dataSheet=sheet;
 		}
 
 		#region IRequiresIndex
@@ -120,7 +120,7 @@ namespace ChartFX.WinForms
 				alignment=(StringAlignment)info.Serialize("Alignment", alignment, StringAlignment.Near);
 				lineAlignment=(StringAlignment)info.Serialize("LineAlignment", lineAlignment, StringAlignment.Near);
 				// May replace the link, or set it to null, depending on what was loaded.
-				link=Link.a(info, link);
+				link=Link.SerializeLink(info, link);
 
 				highlight = (ConditionalHighlightAttributes)info.Serialize( "Highlight", highlight, "ConditionalHighlightAttributes", ObjFlags.None);
 			}
@@ -296,15 +296,15 @@ namespace ChartFX.WinForms
 				if(painter.m_bDetecting)
 				{
 					if(bHorizontal)
-						ChartUtilities.a(ref size);
+						ChartUtilities.Transpose(ref size);
 
-					Rectangle rcFill = ChartUtilities.a(ref rc, ref size, bHorizontal ? lineAlignment : align, bHorizontal ? align : lineAlignment, bHorizontal, false);
+					Rectangle rcFill = ChartUtilities.AlignRectangle(ref rc, ref size, bHorizontal ? lineAlignment : align, bHorizontal ? align : lineAlignment, bHorizontal, false);
 					gx.FillRectangle(painter.m_brushFill, rcFill);
 				}
 				else
 				{
 					if(bHorizontal)
-						ChartUtilities.a(ref rc);
+						ChartUtilities.Transpose(ref rc);
 
 					dt.DrawString(gx, textFont, sText, ref rc);
 				}
@@ -385,7 +385,7 @@ namespace ChartFX.WinForms
 			switch(commandId)
 			{
 			case CommandId.Font:
-				Font=ChartUtilities.a( Font, ref bRefresh );
+				Font=ChartUtilities.PickFont( Font, ref bRefresh );
 				break;
 			case CommandId.TextColor:
 			{
@@ -516,7 +516,7 @@ namespace ChartFX.WinForms
 				// The old text is handed to the data sheet under this object's index before it is
 				// overwritten.
 				if(dataSheet != null)
-					dataSheet.a(objIndex, text);
+					dataSheet.SaveOldText(objIndex, text);
 				text = value;
 				UpdateText();
 			}

@@ -52,16 +52,16 @@ namespace ChartFX.WinForms
 				this.paddingX = painter.m_scaleInfo.LogicalToPhysical(1);
 				// No highlight style is built unless a manager exists with the On mode bit set;
 				// style then stays null and highlight checks in PaintText are skipped.
-				bool flag = owner.highlightAttributes == null || owner.highlightAttributes.HighlightManager == null || (owner.highlightAttributes.HighlightManager.Mode & HighlightModes.On) == 0;
-				if (flag)
+				bool highlightOff = owner.highlightAttributes == null || owner.highlightAttributes.HighlightManager == null || (owner.highlightAttributes.HighlightManager.Mode & HighlightModes.On) == 0;
+				if (highlightOff)
 				{
 					this.style = null;
 				}
 				else
 				{
 					this.style = new CellStyle(owner.highlightAttributes.HighlightManager);
-					this.style.c = this.font;
-					owner.highlightAttributes.a(this.style);
+					this.style.font = this.font;
+					owner.highlightAttributes.ApplySelectionColors(this.style);
 				}
 				this.pointInfo = new SeriesPointInfo();
 				this.pointInfo.ForcePoint = true;
@@ -71,7 +71,7 @@ namespace ChartFX.WinForms
 			}
 
 			/// <summary>Monochrome painting: black lines and plain gray stripes.</summary>
-			internal bool d
+			internal bool Monochrome
 			{
 				get { return this.monochrome; }
 			}
@@ -81,7 +81,7 @@ namespace ChartFX.WinForms
 			/// state is asked for, their text colour, the colour of the alternate rows or columns
 			/// (Color.Empty: the same) and the text alignment.
 			/// </summary>
-			internal void a(HighlightType type, System.Drawing.Color textColor, System.Drawing.Color alternateColor, System.Drawing.StringAlignment alignment)
+			internal void BeginGroup(HighlightType type, System.Drawing.Color textColor, System.Drawing.Color alternateColor, System.Drawing.StringAlignment alignment)
 			{
 				this.DisposeTexts();
 				this.highlightType = type;
@@ -103,36 +103,36 @@ namespace ChartFX.WinForms
 			/// </summary>
 			internal HighlightState PaintText(bool withMarker, int series, int point, int column, int row, ref System.Drawing.Rectangle bounds, string text, ref GridAxisState axisState, bool useAlternateText, bool markerHighlighted)
 			{
-				bool flag = false;
-				bool flag2 = false;
+				bool styleChanged = false;
+				bool dimmed = false;
 				HighlightState highlightState = HighlightState.Normal;
 				if (this.style != null)
 				{
 					this.pointInfo.Series = series;
 					this.pointInfo.Point = point;
-					highlightState = this.style.f.GetState(this.highlightType, this.pointInfo);
+					highlightState = this.style.highlightManager.GetState(this.highlightType, this.pointInfo);
 					if (highlightState == HighlightState.Highlighted)
 					{
-						flag = true;
+						styleChanged = true;
 						DataGrid.DrawStyledCell(this.graphics, bounds, ref this.font, ref this.color, this.style);
 					}
-					else if (highlightState == HighlightState.Dimmed && this.style.g)
+					else if (highlightState == HighlightState.Dimmed && this.style.dimmed)
 					{
-						flag = true;
-						flag2 = true;
+						styleChanged = true;
+						dimmed = true;
 					}
 				}
 				// Custom cell styling is skipped for highlighted cells so it cannot override the
 				// highlight.
 				if (highlightState != HighlightState.Highlighted)
 				{
-					flag |= this.owner.ApplyCellStyle(this.graphics, column, row, bounds, ref this.font, ref this.color);
+					styleChanged |= this.owner.ApplyCellStyle(this.graphics, column, row, bounds, ref this.font, ref this.color);
 				}
 				if (text != null)
 				{
 					// The padded and marker-shifted rectangle is used only for drawing text. The
 					// caller's bounds are restored afterwards.
-					System.Drawing.Rectangle rectangle = bounds;
+					System.Drawing.Rectangle savedBounds = bounds;
 					bounds.Inflate(-this.paddingX, -this.paddingY);
 					if (withMarker)
 					{
@@ -143,7 +143,7 @@ namespace ChartFX.WinForms
 					}
 					if (useAlternateText)
 					{
-						if (flag2)
+						if (dimmed)
 						{
 							this.color = this.painter.DimmedColor(this.alternateText.Color);
 						}
@@ -151,13 +151,13 @@ namespace ChartFX.WinForms
 					}
 					else
 					{
-						if (flag2)
+						if (dimmed)
 						{
 							this.color = this.painter.DimmedColor(this.defaultText.Color);
 						}
 						this.defaultText.DrawString(this.graphics, this.font, text, ref bounds, this.color);
 					}
-					bounds = rectangle;
+					bounds = savedBounds;
 					if (withMarker)
 					{
 						// A zero padding means no room was set aside, so no marker is drawn.
@@ -171,7 +171,7 @@ namespace ChartFX.WinForms
 				}
 				// Reset only when this cell changed font or color, so the next cell starts from
 				// the defaults.
-				if (flag)
+				if (styleChanged)
 				{
 					this.color = System.Drawing.Color.Empty;
 					this.font = this.defaultFont;

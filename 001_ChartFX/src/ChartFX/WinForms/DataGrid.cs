@@ -378,7 +378,7 @@ namespace ChartFX.WinForms
         case Keys.Escape:
           e.Handled = true;
           if (verticalState.highlightIndex != -1)
-            highlightAttributes.a(-1);
+            highlightAttributes.Lock(-1);
           verticalState.highlightIndex = horizontalState.highlightIndex = -1;
           ambient.SetFocus();
           break;
@@ -553,7 +553,7 @@ namespace ChartFX.WinForms
       // Closing the editor ends highlight locking, clears the edit indices and unhooks the
       // handlers before the TextBox is removed.
       if (verticalState.highlightIndex != -1)
-        highlightAttributes.a(-1);
+        highlightAttributes.Lock(-1);
 
       verticalState.highlightIndex = horizontalState.highlightIndex = -1;
 
@@ -585,10 +585,10 @@ namespace ChartFX.WinForms
       {
         int series, point;
         this.GetVisibleRange(verticalState.highlightIndex, horizontalState.highlightIndex, out series, out point);
-        this.highlightAttributes.a(ambient as Chart, series, point);
+        this.highlightAttributes.HighlightPoint(ambient as Chart, series, point);
       }
       else
-        this.highlightAttributes.g();
+        this.highlightAttributes.ClearHighlight();
     }
 
     private bool BeginEdit()
@@ -598,7 +598,7 @@ namespace ChartFX.WinForms
       if (verticalState.highlightIndex < 0 || horizontalState.highlightIndex < 0)
         return false;
 
-      this.highlightAttributes.a(1);
+      this.highlightAttributes.Lock(1);
 
       control = new TextBox();
       Axis xAssignedAxis;
@@ -619,7 +619,7 @@ namespace ChartFX.WinForms
       }
 
       Color solidBack, otherColor;
-      ChartUtilities.b(backColor, out solidBack, out otherColor);
+      ChartUtilities.Get3DFaceColors(backColor, out solidBack, out otherColor);
 			control.CausesValidation = false;
       control.ForeColor = foreColor;
       // Only an opaque background is copied to the TextBox, which cannot show partial
@@ -679,7 +679,7 @@ namespace ChartFX.WinForms
         series *= 2;
 
       if (isVertical)
-        ChartUtilities.a(ref point, ref series);
+        ChartUtilities.Exchange(ref point, ref series);
 
       column = point + 1;
       row = this.showHeader ? series + 1 : series;
@@ -695,7 +695,7 @@ namespace ChartFX.WinForms
       point = this.GetColumnOffset(column - 1, false);
 
       if (isVertical)
-        ChartUtilities.a(ref point, ref series);
+        ChartUtilities.Exchange(ref point, ref series);
 
       // Rows are doubled for X/Y pairs. Halving turns a row back into a series; a header value of
       // -1 stays as it is.
@@ -1309,7 +1309,7 @@ namespace ChartFX.WinForms
       if (e.Button != MouseButtons.Left)
         return false;
 
-      int clicks = ChartUtilities.b(e);
+      int clicks = ChartUtilities.GetClickCount(e);
       if (clicks == 1)
       {
         if (this.horizontalState.scrollBar != null && this.horizontalState.scrollBar.IsHit (x, y))
@@ -1347,7 +1347,7 @@ namespace ChartFX.WinForms
       // A highlight index of -1 means no editor is open. While editing, hover highlighting is
       // turned off.
       if (this.verticalState.highlightIndex == -1)
-        this.highlightAttributes.a (e, (IHighlightSource)this);
+        this.highlightAttributes.OnMouseMove (e, (IHighlightSource)this);
 
       return false;
     }
@@ -1364,7 +1364,7 @@ namespace ChartFX.WinForms
       }
 
       if (this.verticalState.highlightIndex == -1)
-        this.highlightAttributes.b (e, (IHighlightSource)this);
+        this.highlightAttributes.OnMouseUp (e, (IHighlightSource)this);
 
       return false;
     }
@@ -1376,19 +1376,19 @@ namespace ChartFX.WinForms
         return;
 
       if (this.verticalState.highlightIndex == -1)
-        this.highlightAttributes.b ((IHighlightSource)this);
+        this.highlightAttributes.OnMouseLeave ((IHighlightSource)this);
     }
 
     void IDockableBarMouse.OnMouseEnter() 
     {
       if (this.verticalState.highlightIndex == -1)
-        ((HighlightLegendAttributes)highlightAttributes).a((IHighlightSource)this);
+        ((HighlightLegendAttributes)highlightAttributes).OnMouseEnter((IHighlightSource)this);
     }
 
     void IDockableBarMouse.OnMouseHover() 
     {
       if (this.verticalState.highlightIndex == -1)
-        highlightAttributes.c((IHighlightSource)this);
+        highlightAttributes.OnMouseHover((IHighlightSource)this);
     }
 
     void IDockableBarMouse.OnCancel()
@@ -1425,8 +1425,8 @@ namespace ChartFX.WinForms
 				case BarEvent.BestSize:
           {
             BarBestSize bispLok = (BarBestSize)param;
-            bool limitHeight = ChartUtilities.b(bispLok.nDockPos);
-            bool limitWidth = ChartUtilities.a(bispLok.nDockPos);
+            bool limitHeight = ChartUtilities.IsTopOrBottom(bispLok.nDockPos);
+            bool limitWidth = ChartUtilities.IsVertical(bispLok.nDockPos);
 
             int w = bispLok.rTotal.Width;
             int h = bispLok.rTotal.Height;
@@ -1462,7 +1462,7 @@ namespace ChartFX.WinForms
 					break;
         case BarEvent.VisibleChanged:
           if (highlightAttributes != null)
-            highlightAttributes.a((bool) param);
+            highlightAttributes.SetVisible((bool) param);
           RequestRepaint(RepaintFlags.Layout);
           break;
       }
@@ -1555,7 +1555,7 @@ namespace ChartFX.WinForms
     {
       CommandId id = (CommandId)e.nID;
       if (id == CommandId.Font)
-        Font = ChartUtilities.a(Font, ref handled);
+        Font = ChartUtilities.PickFont(Font, ref handled);
       else if (id == CommandId.ToolLeft)
         Dock = (DockArea)e.nID2;
     }
@@ -1636,10 +1636,10 @@ namespace ChartFX.WinForms
 
     private void PaintInterlacedRows(IGraphicsEx gx, ref CellPainter a)
     {
-      Brush lineBrush = new SolidBrush(a.d ? Color.Black : HorizontalGridColor);
+      Brush lineBrush = new SolidBrush(a.Monochrome ? Color.Black : HorizontalGridColor);
       Brush altBrush = null;
       if (interlaced == Interlaced.Horizontal)
-        altBrush = new SolidBrush(a.d ? Color.LightGray : BackColorDataAlternate);
+        altBrush = new SolidBrush(a.Monochrome ? Color.LightGray : BackColorDataAlternate);
 
       Rectangle rcline = new Rectangle(gridRect.X, 0, contentRect.Width + (contentRect.X - gridRect.X), 1);
       Rectangle rlineLok = new Rectangle(gridRect.X, contentRect.Y, verticalState.CellSize, rowHeight);
@@ -1652,7 +1652,7 @@ namespace ChartFX.WinForms
       {
         // Row edges use proportional division of the content height so rounding is spread out
         // instead of piling up at the bottom.
-        rlineLok.Height = contentRect.Y + ChartUtilities.a(rown + 1, contentRect.Height, verticalState.VisibleCount) - rlineLok.Y;
+        rlineLok.Height = contentRect.Y + ChartUtilities.Prorate(rown + 1, contentRect.Height, verticalState.VisibleCount) - rlineLok.Y;
         rcline.Y = rlineLok.Y;
 
         // Alternate shading uses the absolute row, including the scroll offset, so the stripes
@@ -1675,10 +1675,10 @@ namespace ChartFX.WinForms
 
     private void PaintInterlacedColumns(IGraphicsEx gx, ref CellPainter a)
     {
-      Brush lineBrush = new SolidBrush(a.d ? Color.Black : VerticalGridColor);
+      Brush lineBrush = new SolidBrush(a.Monochrome ? Color.Black : VerticalGridColor);
       Brush altBrush = null;
       if (interlaced == Interlaced.Vertical)
-        altBrush = new SolidBrush(a.d ? Color.LightGray : BackColorDataAlternate);
+        altBrush = new SolidBrush(a.Monochrome ? Color.LightGray : BackColorDataAlternate);
 
       Rectangle rcol = new Rectangle(gridRect.X, contentRect.Y, 1, contentRect.Height + 1);
       gx.FillRectangle(lineBrush, rcol);
@@ -1690,7 +1690,7 @@ namespace ChartFX.WinForms
       int n = 0;
       while (n < horizontalState.VisibleCount)
       {
-        rectLok.Width = contentRect.X + ChartUtilities.a(n + 1, contentRect.Width, horizontalState.VisibleCount) - rectLok.X;
+        rectLok.Width = contentRect.X + ChartUtilities.Prorate(n + 1, contentRect.Width, horizontalState.VisibleCount) - rectLok.X;
         rcol.X = rectLok.X;
 
         if (interlaced == Interlaced.Vertical && (n + horizontalState.ScrollOffset) % 2 == 1)
@@ -1733,7 +1733,7 @@ namespace ChartFX.WinForms
 
       StringAlignment alignment = ambient.RightToLeft ? StringAlignment.Far : StringAlignment.Near;
       Color c = interlaced == Interlaced.Horizontal ? TextColorDataAlternate : Color.Empty;
-      a.a(isVertical ? HighlightType.Point : HighlightType.Series, TextColorData, c, alignment);
+      a.BeginGroup(isVertical ? HighlightType.Point : HighlightType.Series, TextColorData, c, alignment);
 
       if (isVertical)
         sc.m_currentPoint += sc.m_pointSign * offset;
@@ -1744,7 +1744,7 @@ namespace ChartFX.WinForms
       Rectangle vp = new Rectangle(gridRect.X, contentRect.Y, verticalState.CellSize, rowHeight);
       while (n < last)
       {
-        vp.Height = contentRect.Y + ChartUtilities.a(n - verticalState.ScrollOffset + 1, contentRect.Height, verticalState.VisibleCount) - vp.Y;
+        vp.Height = contentRect.Y + ChartUtilities.Prorate(n - verticalState.ScrollOffset + 1, contentRect.Height, verticalState.VisibleCount) - vp.Y;
 
         // Only even rows of a doubled pair start a label; the odd row belongs to the same series.
         if (!doubled || (n & 1) == 0)
@@ -1780,7 +1780,7 @@ namespace ChartFX.WinForms
       bool drawLine = horizontalState.labels.DrawLine(sc);
       int n = horizontalState.ScrollOffset;
 
-      a.a(isVertical ? HighlightType.Series : HighlightType.Point, TextColorHeader, Color.Empty, StringAlignment.Center);
+      a.BeginGroup(isVertical ? HighlightType.Series : HighlightType.Point, TextColorHeader, Color.Empty, StringAlignment.Center);
 
       if (isVertical)
         sc.m_currentSeries += sc.m_seriesSign * offset;
@@ -1790,7 +1790,7 @@ namespace ChartFX.WinForms
       Rectangle vp = new Rectangle(contentRect.X, gridRect.Y, columnWidth, rowHeight);
       while (n < last)
       {
-        vp.Width = contentRect.X + ChartUtilities.a(n - horizontalState.ScrollOffset + 1, contentRect.Width, horizontalState.VisibleCount) - vp.X;
+        vp.Width = contentRect.X + ChartUtilities.Prorate(n - horizontalState.ScrollOffset + 1, contentRect.Width, horizontalState.VisibleCount) - vp.X;
 
         if (!doubled || (n & 1) == 0)
         {
@@ -1822,14 +1822,14 @@ namespace ChartFX.WinForms
       int firstSeries = this.GetColumnOffset(verticalState.ScrollOffset, true);
 
       Color c = interlaced != Interlaced.None ? TextColorDataAlternate : Color.Empty;
-      a.a(HighlightType.SeriesPoint, TextColorData, c, StringAlignment.Far);
+      a.BeginGroup(HighlightType.SeriesPoint, TextColorData, c, StringAlignment.Far);
 
       int seriesIndex = firstSeries;
       Rectangle vp = contentRect;
       int row = verticalState.ScrollOffset;
       while (row < lastRow)
       {
-        vp.Height = contentRect.Y + ChartUtilities.a(row - verticalState.ScrollOffset + 1, height, verticalState.VisibleCount) - vp.Y;
+        vp.Height = contentRect.Y + ChartUtilities.Prorate(row - verticalState.ScrollOffset + 1, height, verticalState.VisibleCount) - vp.Y;
 
         // Rows above the grid are skipped. The first row past the bottom ends painting.
         if (vp.Bottom >= gridRect.Y)
@@ -1851,7 +1851,7 @@ namespace ChartFX.WinForms
           int column = horizontalState.ScrollOffset;
           while (column < lastColumn)
           {
-            vp.Width = contentRect.X + ChartUtilities.a(column - horizontalState.ScrollOffset + 1, width, horizontalState.VisibleCount) - vp.X;
+            vp.Width = contentRect.X + ChartUtilities.Prorate(column - horizontalState.ScrollOffset + 1, width, horizontalState.VisibleCount) - vp.X;
 
             if (vp.Right >= gridRect.X)
             {
@@ -1997,7 +1997,7 @@ namespace ChartFX.WinForms
       if (cellAttributes == null)
         return false;
 
-      if (!cellAttributes.a(attributes, row, column))
+      if (!cellAttributes.ApplyTo(attributes, row, column))
         return false;
 
       Pen pen = null;
@@ -2031,9 +2031,9 @@ namespace ChartFX.WinForms
 
     private static void DrawStyledCell(IGraphicsEx gx, Rectangle bounds, ref Font font, ref Color textColor, CellStyle style)
     {
-      font = style.c;
-      textColor = style.d;
-      FillAndOutline(gx, bounds, style.aal, style.b);
+      font = style.font;
+      textColor = style.textColor;
+      FillAndOutline(gx, bounds, style.fill, style.outline);
     }
 
     private static void FillAndOutline(IGraphicsEx gx, Rectangle bounds, Brush brush, Pen pen)
@@ -2079,7 +2079,7 @@ namespace ChartFX.WinForms
       point = column;
 
       if (isVertical)
-        ChartUtilities.a(ref series, ref point);
+        ChartUtilities.Exchange(ref series, ref point);
 
       // With separate X values, even rows hold a series' X values and odd rows its Y values, so
       // the row is halved to get the series.
@@ -2188,10 +2188,10 @@ namespace ChartFX.WinForms
         AxisX axisX;
         AxisY axisY;
         ambient.GetSeriesAxes(series, out axisX, out axisY);
-        ChartUtilities.a(axisY.MeasureLabels(gx, font, true), ref maxCharSize);
+        ChartUtilities.EnlargeToFit(axisY.MeasureLabels(gx, font, true), ref maxCharSize);
 
         if (hasSeriesLabels)
-          ChartUtilities.a(axisX.MeasureLabels(gx, font, true), ref maxCharSize);
+          ChartUtilities.EnlargeToFit(axisX.MeasureLabels(gx, font, true), ref maxCharSize);
 
         series++;
       }
@@ -2387,8 +2387,8 @@ namespace ChartFX.WinForms
 
     private void SwapAxisStates()
     {
-      ChartUtilities.a(ref horizontalState.padding, ref verticalState.padding);
-      ChartUtilities.a(ref horizontalState.TotalCount, ref verticalState.TotalCount);
+      ChartUtilities.Exchange(ref horizontalState.padding, ref verticalState.padding);
+      ChartUtilities.Exchange(ref horizontalState.TotalCount, ref verticalState.TotalCount);
 
       var iLegendItemCollection = verticalState.labels;
       verticalState.labels = horizontalState.labels;
@@ -2400,7 +2400,7 @@ namespace ChartFX.WinForms
       HighlightModes mode = args.Mode;
       if ((mode & HighlightModes.GlobalChange) != 0)
       {
-        this.highlightAttributes.a(mode);
+        this.highlightAttributes.OnModeChanged(mode);
         return;
       }
 

@@ -83,8 +83,8 @@ namespace ChartFX.WinForms
 			base.Dispose();
 			if ( this.seriesAttributes != null)
 				((IDisposable)this.seriesAttributes).Dispose();
-			ChartUtilities.a( ref this.attributes.pointLabels.font, false);
-			ChartUtilities.a( ref this.attributes.markerFont, true);
+			ChartUtilities.ReleaseFont( ref this.attributes.pointLabels.font, false);
+			ChartUtilities.ReleaseFont( ref this.attributes.markerFont, true);
 			this.galleryTypes = null;
 		}
 
@@ -99,18 +99,18 @@ namespace ChartFX.WinForms
 				// directions must visit the items in the same order.
 				if ( ( persist.Flags & PersFlags.Flags) != 0)
 				{
-					uint num2 = (uint)this.attributes.flags;
-					num2 = ChartUtilities.SerializeFlag( persist, "Horizontal", num2, (uint)AttributesFlags.Horizontal, false, true);
-					num2 = ChartUtilities.SerializeFlag( persist, "MultipleColors", num2, (uint)AttributesFlags.EachBar, false, true);
+					uint flags = (uint)this.attributes.flags;
+					flags = ChartUtilities.SerializeFlag( persist, "Horizontal", flags, (uint)AttributesFlags.Horizontal, false, true);
+					flags = ChartUtilities.SerializeFlag( persist, "MultipleColors", flags, (uint)AttributesFlags.EachBar, false, true);
 					if ( persist.OpenElement( "Border"))
 					{
 						persist.Serialize( "Width", ref this.attributes.border.width, (short)1);
 						persist.Serialize( "Color", ref this.attributes.border.color);
 						this.attributes.border.dashStyle = (DashStyle)persist.Serialize( "Style", this.attributes.border.dashStyle, DashStyle.Solid);
 						this.attributes.borderEffect = (BorderEffect)persist.Serialize( "Effect", this.attributes.borderEffect, BorderEffect.Dark);
-						num2 = ChartUtilities.SerializeFlag( persist, "Visible", num2, (uint)AttributesFlags.NoBorders, true, false);
-						num2 = ChartUtilities.SerializeFlag( persist, "UseForLines", num2, (uint)AttributesFlags.UseBorderForLines, false, true);
-						num2 = ChartUtilities.SerializeFlag( persist, "BetweenSegments", num2, (uint)AttributesFlags.InternalBorder, false, true);
+						flags = ChartUtilities.SerializeFlag( persist, "Visible", flags, (uint)AttributesFlags.NoBorders, true, false);
+						flags = ChartUtilities.SerializeFlag( persist, "UseForLines", flags, (uint)AttributesFlags.UseBorderForLines, false, true);
+						flags = ChartUtilities.SerializeFlag( persist, "BetweenSegments", flags, (uint)AttributesFlags.InternalBorder, false, true);
 						persist.CloseElement();
 					}
 					if ( persist.OpenElement( "Line"))
@@ -123,7 +123,7 @@ namespace ChartFX.WinForms
 					}
 					// The flag bits are collected in a local copy and stored back only after the
 					// Border and Line elements have been handled.
-					this.attributes.flags = (AttributesFlags)num2;
+					this.attributes.flags = (AttributesFlags)flags;
 				}
 				else
 				{
@@ -149,18 +149,18 @@ namespace ChartFX.WinForms
 			}
 			if ( ( fileContents & FileContents.General) != 0)
 			{
-				this.galleryTypes = (IGalleryType[])persist.Serialize( "GalleryArray", this.galleryTypes, null, (ObjFlags)544);
+				this.galleryTypes = (IGalleryType[])persist.Serialize( "GalleryArray", this.galleryTypes, null, ObjFlags.Array | ObjFlags.Final);
 				persist.Serialize( "Volume", ref this.attributes.volume, (short)75);
 				persist.Serialize( "MarkerSize", ref this.attributes.markerSize, (short)3);
 				this.attributes.markerShape = (MarkerShape)persist.Serialize( "MarkerShape", this.attributes.markerShape, MarkerShape.Marble);
 				this.attributes.barShape = (BarShape)persist.Serialize( "BarShape", this.attributes.barShape, BarShape.Rectangle);
 				persist.Serialize( "Picture", ref this.attributes.image);
-				this.attributes.link = Link.a( persist, this.attributes.link);
+				this.attributes.link = Link.SerializeLink( persist, this.attributes.link);
 				this.attributes.stacked = (Stacked)persist.Serialize( "Stacked", this.attributes.stacked, Stacked.No);
 				persist.Serialize( "MarkerStep", ref this.attributes.markerStep, (short)1);
 				Gallery gallery = (Gallery)persist.Serialize( "Gallery", this.attributes.gallery, Gallery.Lines);
 				this.pointLabelOrganizer = (PointLabelOrganizer)persist.Serialize("PointLabelOrganizer", this.pointLabelOrganizer, "PointLabelOrganizer", ObjFlags.None);
-				IGalleryType galleryType3 = null;
+				IGalleryType extensionGalleryType = null;
 				// Galleries numbered above 20 carry their own index and attribute object, which
 				// are only stored in the compact format.
 				if ( (int)gallery > 20)
@@ -170,7 +170,7 @@ namespace ChartFX.WinForms
 						persist.Serialize( "GalleryIndex", ref this.attributes.galleryIndex, 0);
 						this.attributes.galleryType = (IGalleryType)persist.Serialize( "GalleryAttributes", this.attributes.galleryType, null, ObjFlags.Polymorphic);
 					}
-					galleryType3 = this.attributes.galleryType;
+					extensionGalleryType = this.attributes.galleryType;
 				}
 				// On load the gallery is applied with updateLevel raised, so restoring the file
 				// never shows the designer prompt or removes series overrides. Activation is
@@ -178,18 +178,18 @@ namespace ChartFX.WinForms
 				if ( !saving)
 				{
 					this.updateLevel++;
-					this.ActivateGallery( gallery, (int)gallery > 20 ? this.attributes.galleryIndex : (int)gallery, galleryType3, galleryType3 as IGalleryTypeEx, true);
+					this.ActivateGallery( gallery, (int)gallery > 20 ? this.attributes.galleryIndex : (int)gallery, extensionGalleryType, extensionGalleryType as IGalleryTypeEx, true);
 					AmbientUtils.SetAmbient( this.attributes.galleryType, Ambient);
 					this.updateLevel--;
 					// Every cached gallery object other than the active one still needs the chart
 					// ambient set after loading.
-					IGalleryType[] array = this.galleryTypes;
-					for ( int num3 = 0; array != null && num3 < array.Length; num3++)
+					IGalleryType[] cachedTypes = this.galleryTypes;
+					for ( int i = 0; cachedTypes != null && i < cachedTypes.Length; i++)
 					{
-						IGalleryType galleryType4 = array[num3];
-						if ( galleryType4 != this.attributes.galleryType)
+						IGalleryType cachedType = cachedTypes[i];
+						if ( cachedType != this.attributes.galleryType)
 						{
-							AmbientUtils.SetAmbient( galleryType4, Ambient);
+							AmbientUtils.SetAmbient( cachedType, Ambient);
 						}
 					}
 				}
@@ -214,7 +214,7 @@ namespace ChartFX.WinForms
 			// true, the lookup goes through the general resolution path.
 			if ( !fallback)
 				return this.attributes.GetAttribute(attributeCode);
-			return this.a( attributeCode, -1, -1, this);
+			return this.ResolveAttribute( attributeCode, -1, -1, this);
 		}
 
 		/// <summary>
@@ -269,7 +269,7 @@ namespace ChartFX.WinForms
 			}
 			// The cached fields in attributes must be refreshed right after the switch, or they
 			// keep the previous gallery's type and properties.
-			this.a( gallery, galleryIndex, galleryType, galleryTypeEx);
+			this.SetGallery( gallery, galleryIndex, galleryType, galleryTypeEx);
 			this.SyncGalleryAttributes();
 			if ( !suppressActivation && this.GalleryTypeEx != null)
 			{
@@ -288,7 +288,7 @@ namespace ChartFX.WinForms
 			this.galleryTypes[ (int)gallery -1] = galleryType;
 			if ( select)
 			{
-				this.a( gallery, (int)gallery, galleryType, galleryType as IGalleryTypeEx);
+				this.SetGallery( gallery, (int)gallery, galleryType, galleryType as IGalleryTypeEx);
 				this.SyncGalleryAttributes();
 			}
 		}
@@ -457,7 +457,7 @@ namespace ChartFX.WinForms
 				// These cases fall back to a chart-wide change instead of a per-series one.
 				if ( ( properties & GalleryProp.NoMulti) != 0
 					|| ( numSeries == seriesCount && this.GalleryTypeEx == null)
-					|| ( properties & (GalleryProp)4096) != ( this.TypeProp & (GalleryProp)4096))
+					|| ( properties & GalleryProp.Axis) != ( this.TypeProp & GalleryProp.Axis))
 				{
 					series = -1;
 				}
@@ -473,9 +473,9 @@ namespace ChartFX.WinForms
 			if ( series == -1)
 			{
 				spreadSeries = false;
-				if ( ( oldProperties & (GalleryProp)268439552) != ( properties & (GalleryProp)268439552))
+				if ( ( oldProperties & (GalleryProp.Axis | GalleryProp.Percentage)) != ( properties & (GalleryProp.Axis | GalleryProp.Percentage)))
 				{
-					repaintFlags |= (RepaintFlags)4111;
+					repaintFlags |= RepaintFlags.AllScales | RepaintFlags.Layout;
 				}
 				this.ActivateGallery( gallery, galleryIndex, galleryType, galleryTypeEx, false);
 			}
@@ -517,16 +517,16 @@ namespace ChartFX.WinForms
 				}
 				for ( i = 0; i < numSeries; i++, first++)
 				{
-					this.chart.GetSeriesAttributes( first).a( gallery, galleryIndex, galleryType, galleryTypeEx);
+					this.chart.GetSeriesAttributes( first).SetGallery( gallery, galleryIndex, galleryType, galleryTypeEx);
 				}
 				for ( ; i < oldNumSeries; i++, first++)
 				{
-					this.chart.GetSeriesAttributes( first).a( Gallery.Lines, 1, null, null);
+					this.chart.GetSeriesAttributes( first).SetGallery( Gallery.Lines, 1, null, null);
 				}
 			}
 			else if ( series != -1)
 			{
-				target.a( gallery, galleryIndex, galleryType, galleryTypeEx);
+				target.SetGallery( gallery, galleryIndex, galleryType, galleryTypeEx);
 			}
 			// After spreading a non-XY gallery while the global gallery is XY and X values exist,
 			// the global gallery is switched too. updateLevel is raised so this internal change
@@ -543,18 +543,18 @@ namespace ChartFX.WinForms
 			Ambient.ScaleInfo.m_bHorizontal = this.IsHorizontalGallery();
 			if ( wasHorizontal != Ambient.ScaleInfo.m_bHorizontal)
 			{
-				repaintFlags |= (RepaintFlags)524288;
+				repaintFlags |= RepaintFlags.AxesChanged;
 			}
 			if ( !spreadSeries)
 			{
-				repaintFlags |= (RepaintFlags)32768;
+				repaintFlags |= RepaintFlags.Recalc;
 			}
 			// With stacking on, a change in this gallery property between old and new calls for an
 			// extra repaint flag.
 			if ( series == -1 && this.attributes.stacked != Stacked.No
-				&& ( oldProperties & (GalleryProp)16) != ( this.GalleryType.GetProperties( (int)gallery) & (GalleryProp)16))
+				&& ( oldProperties & GalleryProp.Stacked) != ( this.GalleryType.GetProperties( (int)gallery) & GalleryProp.Stacked))
 			{
-				repaintFlags |= (RepaintFlags)2097152;
+				repaintFlags |= RepaintFlags.Calculate;
 			}
 			Ambient.Repaint( repaintFlags);
 			Ambient.ReloadLegendBox();
@@ -641,7 +641,7 @@ namespace ChartFX.WinForms
 				{
 					attributes.SetFlag(AttributesFlags.Horizontal, value);
 					Ambient.ScaleInfo.m_bHorizontal = this.IsHorizontalGallery();
-					this.a( (RepaintFlags)2031679);
+					this.RequestRepaint( (RepaintFlags)2031679);
 				}
 			}
 		}
@@ -662,7 +662,7 @@ namespace ChartFX.WinForms
 				if ( attributes.stacked != value)
 				{
 					SetAttribute( AttributeCode.Stacked, value);
-					this.a( (RepaintFlags)2097184);
+					this.RequestRepaint( RepaintFlags.Scale | RepaintFlags.Calculate);
 				}
 			}
 		}
@@ -708,7 +708,7 @@ namespace ChartFX.WinForms
 			{
 				attributes.SetFlag(AttributesFlags.EachBar, value);
 				Ambient.ReloadLegendBox();
-				this.a( (RepaintFlags)4912);
+				this.RequestRepaint( (RepaintFlags)4912);
 			}
 		}
 
@@ -925,7 +925,7 @@ namespace ChartFX.WinForms
 		}
 
 		/// <summary>Asks the chart to repaint the parts the change touched.</summary>
-		private void a( RepaintFlags flags)
+		private void RequestRepaint( RepaintFlags flags)
 		{
 			Invalidate( flags);
 		}

@@ -97,12 +97,12 @@ namespace ChartFX.WinForms
             }
             persist.Serialize("MarginX", ref this.marginX, 5);
             persist.Serialize("MarginY", ref this.marginY, 7);
-            this.itemAttributes = (LegendItemAttributesCollection) persist.Serialize("ItemAttributes", this.itemAttributes, "LegendItemAttributesCollection", (ObjFlags) 4);
+            this.itemAttributes = (LegendItemAttributesCollection) persist.Serialize("ItemAttributes", this.itemAttributes, "LegendItemAttributesCollection", ObjFlags.Collection);
             // Older file versions lack these keys. FileVersion gates each one so that loading an
             // older file keeps the current values.
             if (persist.FileVersion >= 3)
             {
-                this.customItems = (CustomLegendItemCollection) persist.Serialize("CustomItems", this.customItems, "CustomLegendItemCollection", (ObjFlags) 4);
+                this.customItems = (CustomLegendItemCollection) persist.Serialize("CustomItems", this.customItems, "CustomLegendItemCollection", ObjFlags.Collection);
             }
             if (persist.FileVersion >= 4)
             {
@@ -146,7 +146,7 @@ namespace ChartFX.WinForms
             base.Dispose(disposing);
             this.ambientFont.Dispose();
             // Custom items are created lazily and may still be null here.
-            ChartUtilities.a(this.customItems);
+            ChartUtilities.TryDispose(this.customItems);
         }
 
         private void RequestRepaint(RepaintFlags repaintFlags)
@@ -164,7 +164,7 @@ namespace ChartFX.WinForms
                 case BarEvent.VisibleChanged:
                     if (this.highlight != null)
                     {
-                        this.highlight.a((bool) param);
+                        this.highlight.SetVisible((bool) param);
                     }
                     this.RequestRepaint(RepaintFlags.RedrawFrame);
                     break;
@@ -276,29 +276,29 @@ namespace ChartFX.WinForms
 
         bool IDockableBarMouse.OnMouseMove(MouseEventArgs e)
         {
-            this.highlight.a(e, this);
+            this.highlight.OnMouseMove(e, this);
             return false;
         }
 
         bool IDockableBarMouse.OnMouseUp(MouseEventArgs e)
         {
-            this.highlight.b(e, this);
+            this.highlight.OnMouseUp(e, this);
             return false;
         }
 
         void IDockableBarMouse.OnMouseLeave()
         {
-            this.highlight.b(this);
+            this.highlight.OnMouseLeave(this);
         }
 
         void IDockableBarMouse.OnMouseEnter()
         {
-            this.highlight.a(this);
+            this.highlight.OnMouseEnter(this);
         }
 
         void IDockableBarMouse.OnMouseHover()
         {
-            this.highlight.c(this);
+            this.highlight.OnMouseHover(this);
         }
 
         void IDockableBarMouse.OnCancel()
@@ -330,7 +330,7 @@ namespace ChartFX.WinForms
             }
             else
             {
-                this.highlight.a(mode);
+                this.highlight.OnModeChanged(mode);
             }
         }
 
@@ -392,7 +392,7 @@ namespace ChartFX.WinForms
                     return;
 
                 case CommandId.Font:
-                    this.Font = ChartUtilities.a(this.Font, ref handled);
+                    this.Font = ChartUtilities.PickFont(this.Font, ref handled);
                     return;
             }
         }
@@ -495,7 +495,7 @@ namespace ChartFX.WinForms
             bool inverted = false;
             if (this.itemAttributes != null)
             {
-                LegendItemAttributes collectionAttributes = this.itemAttributes.a((ILegendBoxItemCollection) items);
+                LegendItemAttributes collectionAttributes = this.itemAttributes.FindExisting((ILegendBoxItemCollection) items);
                 if (collectionAttributes != null)
                 {
                     ApplyItemAttributes(collectionAttributes, ref collectionColor, ref font);
@@ -545,7 +545,7 @@ namespace ChartFX.WinForms
                 Color color = collectionColor;
                 if (this.itemAttributes != null)
                 {
-                    LegendItemAttributes itemAttr = this.itemAttributes.a((ILegendBoxItemCollection) items, index);
+                    LegendItemAttributes itemAttr = this.itemAttributes.FindExisting((ILegendBoxItemCollection) items, index);
                     if (itemAttr != null)
                     {
                         if (!itemAttr.Visible)
@@ -575,7 +575,7 @@ namespace ChartFX.WinForms
                 if (painter.m_bDetecting)
                 {
                     Size labelSize = gx.MeasureString(label, font).ToSize();
-                    Rectangle labelRect = ChartUtilities.a(ref textRect, ref labelSize, alignment, lineAlignment, false, alignment == StringAlignment.Far);
+                    Rectangle labelRect = ChartUtilities.AlignRectangle(ref textRect, ref labelSize, alignment, lineAlignment, false, alignment == StringAlignment.Far);
                     gx.FillRectangle(painter.m_brushFill, labelRect);
                 }
                 else
@@ -605,7 +605,7 @@ namespace ChartFX.WinForms
                     if (painter.m_bDetecting)
                     {
                         Size keySize = gx.MeasureString(key, font).ToSize();
-                        Rectangle rect = ChartUtilities.a(ref keyRect, ref keySize, StringAlignment.Near, StringAlignment.Near, false, alignment == StringAlignment.Far);
+                        Rectangle rect = ChartUtilities.AlignRectangle(ref keyRect, ref keySize, StringAlignment.Near, StringAlignment.Near, false, alignment == StringAlignment.Far);
                         gx.FillRectangle(painter.m_brushFill, rect);
                     }
                     else
@@ -815,14 +815,14 @@ namespace ChartFX.WinForms
             // markerWidth or the font height once RecalcLayout has run.
             int maxColumns = Math.Min(this.itemCount, size.Width / this.itemWidth);
             int maxRows = Math.Min(this.itemCount, height / this.itemHeight);
-            if (ChartUtilities.a(dock))
+            if (ChartUtilities.IsVertical(dock))
             {
                 if (maxRows == 0)
                 {
                     columns = rows = 0;
                     return;
                 }
-                // When ChartUtilities.a(dock) holds, the grid fills column by column. It takes as
+                // When ChartUtilities.IsVertical(dock) holds, the grid fills column by column. It takes as
                 // many rows as fit and rounds the column count up. Example: 7 items and 3 rows
                 // give 3 columns, then rows = ceil(7/3) = 3.
                 columns = ((this.itemCount + maxRows) - 1) / maxRows;
@@ -886,12 +886,12 @@ namespace ChartFX.WinForms
             // the spare space. It never shrinks below the measured item size. Row and column
             // counts must be nonzero here, and callers check this first.
             cellHeight = this.itemHeight;
-            if (ChartUtilities.b(base.Dock) || (this.contentLayout == ChartFX.WinForms.ContentLayout.Center))
+            if (ChartUtilities.IsTopOrBottom(base.Dock) || (this.contentLayout == ChartFX.WinForms.ContentLayout.Center))
             {
                 cellHeight = Math.Max(cellHeight, rect.Height / this.rowCount);
             }
             cellWidth = this.itemWidth;
-            if (ChartUtilities.a(base.Dock) || (this.contentLayout == ChartFX.WinForms.ContentLayout.Center))
+            if (ChartUtilities.IsVertical(base.Dock) || (this.contentLayout == ChartFX.WinForms.ContentLayout.Center))
             {
                 cellWidth = Math.Max(cellWidth, rect.Width / this.columnCount);
             }
@@ -923,7 +923,7 @@ namespace ChartFX.WinForms
                 bool visible = true;
                 if (this.itemAttributes != null)
                 {
-                    LegendItemAttributes attributes = this.itemAttributes.a((ILegendBoxItemCollection) legendItem);
+                    LegendItemAttributes attributes = this.itemAttributes.FindExisting((ILegendBoxItemCollection) legendItem);
                     if ((attributes != null) && !attributes.Visible)
                     {
                         visible = false;
@@ -938,7 +938,7 @@ namespace ChartFX.WinForms
             // counting and hit-test order.
             if (this.itemAttributes != null)
             {
-                list.Sort(this.itemAttributes.b());
+                list.Sort(this.itemAttributes.CreateCollectionOrder());
             }
             return list;
         }
@@ -963,7 +963,7 @@ namespace ChartFX.WinForms
                 {
                     continue;
                 }
-                LegendItemAttributes attributes = this.itemAttributes.a((ILegendBoxItemCollection) items, index);
+                LegendItemAttributes attributes = this.itemAttributes.FindExisting((ILegendBoxItemCollection) items, index);
                 if ((attributes != null) && !attributes.Visible)
                 {
                     num--;
@@ -1040,7 +1040,7 @@ namespace ChartFX.WinForms
             bool inverted = false;
             if (this.itemAttributes != null)
             {
-                LegendItemAttributes collectionAttributes = this.itemAttributes.a((ILegendBoxItemCollection) items);
+                LegendItemAttributes collectionAttributes = this.itemAttributes.FindExisting((ILegendBoxItemCollection) items);
                 if (collectionAttributes != null)
                 {
                     inverted = collectionAttributes.Inverted;
@@ -1065,7 +1065,7 @@ namespace ChartFX.WinForms
                 }
                 if (this.itemAttributes != null)
                 {
-                    LegendItemAttributes attributes = this.itemAttributes.a((ILegendBoxItemCollection) items, currentIndex);
+                    LegendItemAttributes attributes = this.itemAttributes.FindExisting((ILegendBoxItemCollection) items, currentIndex);
                     if ((attributes != null) && !attributes.Visible)
                     {
                         continue;

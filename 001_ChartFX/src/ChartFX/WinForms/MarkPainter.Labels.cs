@@ -48,7 +48,7 @@ namespace ChartFX.WinForms {
 			// Pushes the label clear of the marker by markerSize+1 along the label's rotation;
 			// e.g. at 90 degrees with size 4, dx is -5 and dy 0. Only Near and Far line alignments
 			// move it; Center keeps the offset.
-			if(uy==null && (m_dwTypeProp & ChartFX.WinForms.Internal.GalleryProp.Marker)!=0 && m_attributesThis.markerShape!=MarkerShape.None)
+			if(LabelOrganizer==null && (m_dwTypeProp & ChartFX.WinForms.Internal.GalleryProp.Marker)!=0 && m_attributesThis.markerShape!=MarkerShape.None)
 			{
 				if(angle==0)
 				{
@@ -57,7 +57,7 @@ namespace ChartFX.WinForms {
 				}
 				else
 				{
-					radians = AngleMath.b(angle/10.0);
+					radians = AngleMath.DegToRad(angle/10.0);
 					dy=(int)(-System.Math.Cos(radians)*(m_attributesThis.markerSize+1));
 					dx=(int)(-System.Math.Sin(radians)*(m_attributesThis.markerSize+1));
 				}
@@ -72,7 +72,7 @@ namespace ChartFX.WinForms {
 					offset.X+=dx;
 				}
 			}
-			text= m_attributesThis.pointLabels.format!=null?ud.a(m_attributesThis.pointLabels.format,HitType.PointLabels,
+			text= m_attributesThis.pointLabels.format!=null?ud.BuildInfoString(m_attributesThis.pointLabels.format,HitType.PointLabels,
 				m_currentSeries,m_currentPoint,ChartFX.WinForms.Internal.GetInfoStringFlag.None):m_axisY.GetActiveFormat().FormatNumber(value/m_axisY.ScaleUnit);
 			// A host handler may change the text or return null; null suppresses drawing.
 			text=GetPointLabelFromEvent(m_axisY,text,m_currentSeries,m_currentPoint);
@@ -112,28 +112,28 @@ namespace ChartFX.WinForms {
 			System.Drawing.Point[] polygon;
 			System.Drawing.Rectangle bounds;
 			int margin;
-			if(uy!=null)
+			if(LabelOrganizer!=null)
 			{
 				if((m_dwTypeProp & ChartFX.WinForms.Internal.GalleryProp.Marker)!=0 && m_attributesThis.markerShape!=MarkerShape.None)margin=m_attributesThis.markerSize+1;
 				else margin=0;
-				uy.AddLabel(drawText, text, point, margin, m_labelFont, un, uo);
+				LabelOrganizer.AddLabel(drawText, text, point, margin, m_labelFont, LabelBackBrush, LabelBorderPen);
 				return;
 			}
 			// CurrentObject is cleared while the label is drawn and restored afterwards.
 			currentObject=m_gx.CurrentObject;
 			m_gx.CurrentObject=null;
-			if(un!=null||uo!=null)
+			if(LabelBackBrush!=null||LabelBorderPen!=null)
 			{
 				polygon=drawText.GetTextBounds(m_gx,m_labelFont,text,point, out bounds);
 				if(polygon!=null)
 				{
-					if(un!=null)m_gx.FillPolygon(un,polygon);
-					if(uo!=null)m_gx.DrawPolygon(uo,polygon);
+					if(LabelBackBrush!=null)m_gx.FillPolygon(LabelBackBrush,polygon);
+					if(LabelBorderPen!=null)m_gx.DrawPolygon(LabelBorderPen,polygon);
 				}
 				else
 				{
-					if(un!=null)m_gx.FillRectangle(un,bounds);
-					if(uo!=null)m_gx.DrawRectangle(uo,bounds);
+					if(LabelBackBrush!=null)m_gx.FillRectangle(LabelBackBrush,bounds);
+					if(LabelBorderPen!=null)m_gx.DrawRectangle(LabelBorderPen,bounds);
 				}
 			}
 			drawText.DrawString(m_gx,m_labelFont,text,point);
@@ -187,7 +187,7 @@ namespace ChartFX.WinForms {
 			// crossing with a vertical edge and is skipped.
 			if(count>=2)return;
 			else if(segment.right==segment.left)return;
-			y=segment.top+ChartUtilities.a(segment.bottom-segment.top,x-segment.left,segment.right-segment.left);
+			y=segment.top+ChartUtilities.Prorate(segment.bottom-segment.top,x-segment.left,segment.right-segment.left);
 			if(y<visible.top||y>visible.bottom)return;
 			points[count++]=new System.Drawing.Point(x,y);
 		}
@@ -197,7 +197,7 @@ namespace ChartFX.WinForms {
 			// meets a horizontal edge at one point.
 			if(count>=2)return;
 			else if(segment.top==segment.bottom)return;
-			x=segment.left+ChartUtilities.a(segment.right-segment.left,y-segment.top,segment.bottom-segment.top);
+			x=segment.left+ChartUtilities.Prorate(segment.right-segment.left,y-segment.top,segment.bottom-segment.top);
 			if(x<visible.left||x>visible.right)return;
 			points[count++]=new System.Drawing.Point(x,y);
 		}
@@ -254,7 +254,7 @@ namespace ChartFX.WinForms {
 			}
 			// With two edge crossings, orders them so the one nearer the segment's start X comes
 			// first, keeping the output in drawing order from start to end.
-			if(count==2 && System.Math.Abs(points[0].X-segment.left)>System.Math.Abs(points[1].X-segment.left))ChartUtilities.a(ref points[0], ref points[1]);
+			if(count==2 && System.Math.Abs(points[0].X-segment.left)>System.Math.Abs(points[1].X-segment.left))ChartUtilities.Exchange(ref points[0], ref points[1]);
 			// The segment end is always appended after any edge crossings, so points needs room
 			// for up to three entries.
 			points[count].X=segment.right;

@@ -26,7 +26,7 @@ namespace ChartFX.WinForms
 
 		private Chart m_chart;
 		private readonly IAmbient m_ambient;
-		private PointAttributes[] pa;
+		private PointAttributes[] m_pointAttributes;
 		private int m_s;
 		private int m_p;
 
@@ -56,16 +56,16 @@ namespace ChartFX.WinForms
 			if ( pac != null || sc != null )
 			{
 				int i = 0;
-				pa = new PointAttributes[3];
+				m_pointAttributes = new PointAttributes[3];
 				// put attribute objects in priority order
 				if ( pac != null && p != -1 )
 				{
 					if ( s != -1 )
-						pa[i++] = pac.a(s, p);
-					pa[i++] = pac.a(-1, p);
+						m_pointAttributes[i++] = pac.FindStored(s, p);
+					m_pointAttributes[i++] = pac.FindStored(-1, p);
 				}
 				if ( sc != null && s != -1 )
-					pa[i++] = sc.GetSeriesAt(s);
+					m_pointAttributes[i++] = sc.GetSeriesAt(s);
 			}
 		}
 		#endregion Constructors
@@ -160,7 +160,7 @@ namespace ChartFX.WinForms
 			ScaleInfoBase si = m_ambient.ScaleInfo;
 
 			if (si.m_bHorizontal)
-				ChartUtilities.a(ref x, ref y);
+				ChartUtilities.Exchange(ref x, ref y);
 
 			m_ambient.GetSeriesAxes(m_s, out axisX, out axisY);
 			double valueX = axisX.PixelToValue(si, x);
@@ -199,7 +199,7 @@ namespace ChartFX.WinForms
             ScaleInfoBase si = m_ambient.ScaleInfo;
 
 			if (si.m_bHorizontal)
-				ChartUtilities.a(ref x, ref y);
+				ChartUtilities.Exchange(ref x, ref y);
 
 			m_ambient.GetSeriesAxes(m_s, out axisX, out axisY);
 			pixelValue = axisX.PixelToValue(si, x) - dX;
@@ -329,7 +329,7 @@ namespace ChartFX.WinForms
 				{
 					Font font, fontOld;
 					fontOld = (Font)GetAttribute(AT.PointLabels_Font);
-					font = ChartUtilities.a(fontOld, ref bRepaint);
+					font = ChartUtilities.PickFont(fontOld, ref bRepaint);
 					if (font != fontOld)
 						SetAttribute(AT.PointLabels_Font, font);
 					break;
@@ -366,11 +366,11 @@ namespace ChartFX.WinForms
 		{
 			int i;
 		
-			if ( pa != null )
+			if ( m_pointAttributes != null )
 			{
-				for ( i = 0; i < pa.Length; i++ )
+				for ( i = 0; i < m_pointAttributes.Length; i++ )
 				{
-					PointAttributes o  = pa[i];
+					PointAttributes o  = m_pointAttributes[i];
 					if ( o != null )
 					{
 						// call priority object to get what is supposed to be
@@ -400,11 +400,11 @@ namespace ChartFX.WinForms
 
 		public object GetAttribute(AttributeCode attributeCode)
 		{
-			if ( pa != null )
+			if ( m_pointAttributes != null )
 			{
-				for ( int i = 0; i < pa.Length; i++ )
+				for ( int i = 0; i < m_pointAttributes.Length; i++ )
 				{
-					PointAttributes o = pa[i];
+					PointAttributes o = m_pointAttributes[i];
 					if ( o != null )
 					{
 						Object t = o.GetAttribute( attributeCode, false );
@@ -413,7 +413,7 @@ namespace ChartFX.WinForms
 					}
 				}
 			}
-			return ((PointAttributes)m_chart.AllSeries).a(attributeCode, m_s, m_p, this);
+			return ((PointAttributes)m_chart.AllSeries).ResolveAttribute(attributeCode, m_s, m_p, this);
 		}
 
 		#endregion Attributes
@@ -436,7 +436,7 @@ namespace ChartFX.WinForms
 
 			if (m_chart.ShouldSerializePoint() && m_chart.Highlight.IgnorePointAttributes == false)
 			{
-				PointAttributes pa = m_chart.Points.a(s, p);
+				PointAttributes pa = m_chart.Points.FindStored(s, p);
 				if (pa != null)
 				{
 					e.Resolver = new PointAttributesResolver(m_chart, pa);

@@ -6,8 +6,8 @@ using ChartFX.WinForms.Internal;
 namespace ChartFX.WinForms
 {
 	public class RealTimeSettings : IPersistable
-	{	private IDataEx da;
-		private IDataAmbient ab;
+	{	private IDataEx data;
+		private IDataAmbient ambient;
 		private Line loopMarker;
 		private int bufferSize;
         private RealTimeMode realtimeMode;
@@ -29,8 +29,8 @@ namespace ChartFX.WinForms
 
 		internal void Attach(DataValues data)
 		{
-			this.da = data;
-			this.ab = data.Ambient;
+			this.data = data;
+			this.ambient = data.Ambient;
 		}
 		#endregion
 
@@ -57,7 +57,7 @@ namespace ChartFX.WinForms
 			// An insert that has not filled the buffer leaves the added points shifted in.
 			// Shifting them back restores the order before the head is cleared.
 			if ((this.realTimeFlags & RealTimeFlags.AddingValuesInsert) != 0 && (this.realTimeFlags & RealTimeFlags.BufferFull) == 0)
-				this.da.ShiftData(this.addedPoints);
+				this.data.ShiftData(this.addedPoints);
 
 			this.realTimeFlags &= ~RealTimeFlags.BufferFull;
 		}
@@ -128,8 +128,8 @@ namespace ChartFX.WinForms
 
 		private void Invalidate(RepaintFlags f)
 		{
-			if (ab != null)
-				ab.Repaint(f);
+			if (ambient != null)
+				ambient.Repaint(f);
 		}
 		#region BufferSize
 		public int BufferSize
@@ -143,13 +143,13 @@ namespace ChartFX.WinForms
 				// Resizing rebuilds the data. Series are kept, and the point count is clipped to
 				// the new size, so points beyond it are lost.
 				this.bufferSize = value;
-                int series = this.da.Series;
-                int points = this.da.Points;
-                this.da.SuspendUpdate();
-                this.da.Clear();
-                this.da.Series = series;
-                this.da.Points = System.Math.Min(points, this.bufferSize);
-             	this.da.ResumeUpdate();
+                int series = this.data.Series;
+                int points = this.data.Points;
+                this.data.SuspendUpdate();
+                this.data.Clear();
+                this.data.Series = series;
+                this.data.Points = System.Math.Min(points, this.bufferSize);
+             	this.data.ResumeUpdate();
 				Invalidate(RepaintFlags.FullInvalidate);
 			}
 		}
@@ -173,7 +173,7 @@ namespace ChartFX.WinForms
 			get
 			{
 				if (this.loopMarker == null)
-					this.loopMarker = new Line(this.ab, ElementColor.Red);
+					this.loopMarker = new Line(this.ambient, ElementColor.Red);
 
 				return this.loopMarker;
 			}
@@ -215,7 +215,7 @@ namespace ChartFX.WinForms
                                     : RealTimeFlags.AddingValuesInsert;
             // The current point count is saved first, because the requested count is added onto
             // it.
-            this.pointOffset = this.da.Points;
+            this.pointOffset = this.data.Points;
             this.addedPoints = points;
             points += this.pointOffset;
 
@@ -227,9 +227,9 @@ namespace ChartFX.WinForms
 				points = this.bufferSize;
 			}
 
-			this.da.Points = points;
+			this.data.Points = points;
 			// Updates stay suspended until EndAddData calls ResumeUpdate.
-			this.da.SuspendUpdate();
+			this.data.SuspendUpdate();
 		}
 		#endregion
 
@@ -252,7 +252,7 @@ namespace ChartFX.WinForms
 			}
 
 			bool fullRepaint = true;
-			Axis axis = this.ab.GlobalAttributes.axisX;
+			Axis axis = this.ambient.GlobalAttributes.axisX;
 
 			// Only a scrollable axis or a full buffer allows a partial repaint. Otherwise the
 			// whole view is invalidated.
@@ -265,9 +265,9 @@ namespace ChartFX.WinForms
 					// The marker size is widened by the loop marker's width, or by 1 when no
 					// marker exists, so the invalidated area covers it.
 					int markerSize = 0;
-					if ((this.ab.GlobalAttributes.typeProp & GalleryProp.Marker) != 0)
+					if ((this.ambient.GlobalAttributes.typeProp & GalleryProp.Marker) != 0)
 					{
-						markerSize = this.ab.GlobalAttributes.markerSize;
+						markerSize = this.ambient.GlobalAttributes.markerSize;
 						if (this.loopMarker == null)
 							markerSize++;
 						else
@@ -279,7 +279,7 @@ namespace ChartFX.WinForms
 					int point = append ? oldHead : this.head;
 					for (int i = 0; i < this.addedPoints; i++)
 					{
-						this.ab.InvalidatePoint(point, this.ab.GlobalAttributes.typeProp, true, scrollLabels, markerSize);
+						this.ambient.InvalidatePoint(point, this.ambient.GlobalAttributes.typeProp, true, scrollLabels, markerSize);
 						point++;
 					}
 				}
@@ -288,7 +288,7 @@ namespace ChartFX.WinForms
 					// A full buffer in scroll mode shifts the plot by the added count instead of
 					// repainting. Labels follow the data offset only when scrollLabels is set.
 					this.dataOffset += this.addedPoints;
-					this.ab.ScrollPlotArea(append ? this.addedPoints : -this.addedPoints, scrollLabels, false);
+					this.ambient.ScrollPlotArea(append ? this.addedPoints : -this.addedPoints, scrollLabels, false);
 
 					if (scrollLabels)
 						this.labelOffset = this.dataOffset;
@@ -307,7 +307,7 @@ namespace ChartFX.WinForms
 			// again.
 			this.realTimeFlags &= ~(RealTimeFlags.AddingValuesAdd | RealTimeFlags.AddingValuesInsert);
             this.addedPoints = 0;
-            this.da.ResumeUpdate();
+            this.data.ResumeUpdate();
 
 			if (fullRepaint)
 				this.Invalidate(RepaintFlags.FullInvalidateMoveHScroll | RepaintFlags.IgnorePointLabelSpacing);

@@ -66,7 +66,7 @@ namespace ChartFX.WinForms.Internal
 
 	internal partial interface IPropertyPageProvider
 	{
-		OptionsPage[] CreatePages(OptionsDialog ptc);
+		OptionsPage[] CreatePages(OptionsDialog dialog);
 	}
 }
 
@@ -119,7 +119,7 @@ namespace ChartFX.WinForms.Internal
 {
 	public partial interface IDataSheetAware
 	{
-		void a(DataSheet A_0);
+		void SetDataSheet(DataSheet sheet);
 	}
 }
 

@@ -337,17 +337,17 @@ namespace ChartFX.WinForms.Internal
         b = 0x1,
         HasFont = 0x2,
         HasFullTrust = 0x4,
-        i = 0x8,
-        k = 0x10,
-        l = 0x20000,
-        m = 0x800,
+        FontSupplied = 0x8,
+        IgnoreBackground = 0x10,
+        SkipPostAdd = 0x20000,
+        Disposing = 0x800,
         NoInvalidate = 0x40000,
         NoRepaint = 0x100,
         NoSeriesGalleryValidation = 0x200,
         OnLoading = 0x400,
         Persisted = 0x40,
         PersonalizeInitialized = 0x1000,
-        q = 0x2000,
+        NoDesignTimeSerializeSeries = 0x2000,
         Serializing = 0x4000,
         SeriesNotPersisted = 0x8000,
         StateChanged = 0x10000,
@@ -888,7 +888,7 @@ namespace ChartFX.WinForms.Internal
     }
     public partial interface IAdornment : IDisposable
     {
-        void RecalcLayout(AdornmentItem item, ref Rectangle rect1, ref Rectangle rect2, int flags);
+        void RecalcLayout(AdornmentItem item, ref Rectangle outerRect, ref Rectangle innerRect, int flags);
         void GetInternalOffset(IAdornment adornment, DockArea dockArea, out int x, out int y);
         AdornmentFlags Flags { get; }
         IAdornmentHost Host { get; set; }

@@ -13,7 +13,7 @@ namespace ChartFX.WinForms.Adornments
 		ImageMode mode;
 		Image image;
 		Rectangle rectBounds;
-		IAdornmentHost ih;
+		IAdornmentHost host;
 		Color clrBack;
 		PixelFormat pixelFormat;
 
@@ -41,7 +41,7 @@ namespace ChartFX.WinForms.Adornments
 			return "Image";
 		}
 
-		void IPersistable.Serialize(bool fLoading, IPersistBase ps)
+		void IPersistable.Serialize(bool saving, IPersistBase ps)
 		{
 			this.mode = (ImageMode)ps.Serialize("Mode", (System.Enum)this.mode, (System.Enum)ImageMode.Stretch);
 
@@ -50,7 +50,7 @@ namespace ChartFX.WinForms.Adornments
 
 			// The pixel format is cached from the loaded image, because assigning the field
 			// directly bypasses the Image setter.
-			if (!fLoading)
+			if (!saving)
 				this.pixelFormat = image == null ? PixelFormat.Undefined : image.PixelFormat;
 		}
 
@@ -252,14 +252,14 @@ namespace ChartFX.WinForms.Adornments
 			return AdornmentFlags.DontDrawChildItems;
 		}
 
-		void IAdornment.RecalcLayout(AdornmentItem part, ref Rectangle rect1, ref Rectangle rect2, int fontsize)
+		void IAdornment.RecalcLayout(AdornmentItem part, ref Rectangle outerRect, ref Rectangle innerRect, int flags)
 		{
-			// The second rectangle from layout becomes the bounds that the image is stretched or
+			// The inner rectangle from layout becomes the bounds that the image is stretched or
 			// centred in. If it is empty, the view is used.
-			this.rectBounds = rect2;
+			this.rectBounds = innerRect;
 		}
 
-		void IAdornment.GetInternalOffset(IAdornment adornment, DockArea lea, out int w, out int h)
+		void IAdornment.GetInternalOffset(IAdornment adornment, DockArea dockArea, out int w, out int h)
 		{
 			w = h = 0;
 		}
@@ -276,11 +276,11 @@ namespace ChartFX.WinForms.Adornments
 		{
 			get
 			{
-				return ih;
+				return host;
 			}
 			set
 			{
-				ih = value;
+				host = value;
 			}
 		}
 
@@ -326,8 +326,8 @@ namespace ChartFX.WinForms.Adornments
 				mode = value;
 
 				// Each property change asks the host, if any, to repaint.
-				if (ih != null)
-					ih.OnAdornmentDirty(false, false);
+				if (host != null)
+					host.OnAdornmentDirty(false, false);
 			}
 		}
 
@@ -344,8 +344,8 @@ namespace ChartFX.WinForms.Adornments
 			{
 				image = value;
 				this.pixelFormat = image == null ? PixelFormat.Undefined : image.PixelFormat;
-				if (ih != null)
-					ih.OnAdornmentDirty(false, false);
+				if (host != null)
+					host.OnAdornmentDirty(false, false);
 			}
 		}
 
@@ -361,8 +361,8 @@ namespace ChartFX.WinForms.Adornments
 			{
 				clrBack = value;
 
-				if (ih != null)
-					ih.OnAdornmentDirty(false, false);
+				if (host != null)
+					host.OnAdornmentDirty(false, false);
 			}
 		}
 

@@ -22,8 +22,8 @@ namespace ChartFX.WinForms.Internal.UI
 	}
 
 	/// <summary>
-	/// Reads a designer-style resource set for one form: b names the component whose entries are
-	/// read next ("$this" for the form), c and gs read "component.Property" entries, null when absent.
+	/// Reads a designer-style resource set for one form: SetComponentName names the component whose entries are
+	/// read next ("$this" for the form), GetObject and GetString read "component.Property" entries, null when absent.
 	/// </summary>
 	public class ResourceContext
 	{
@@ -38,24 +38,24 @@ namespace ChartFX.WinForms.Internal.UI
 		}
 
 		/// <summary>The component whose entries are being read.</summary>
-		internal string d
+		internal string ComponentName
 		{
 			get { return name; }
 		}
 
-		internal void b(string name)
+		internal void SetComponentName(string name)
 		{
 			this.name = name;
 		}
 
-		internal object c(string property)
+		internal object GetObject(string property)
 		{
 			if (resourceSet == null)
 				return null;
 			return resourceSet.GetObject(name + "." + property);
 		}
 
-		internal string gs(string property)
+		internal string GetString(string property)
 		{
 			if (resourceSet == null)
 				return null;

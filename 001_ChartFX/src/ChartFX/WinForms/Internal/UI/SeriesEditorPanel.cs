@@ -46,7 +46,7 @@ namespace ChartFX.WinForms.Internal.UI
         private CommandComboBox cbGallery;
         private CommandComboBox cbScheme;
 
-        private ResourceSet rm;
+        private ResourceSet resourceSet;
         private Chart chart;
         private IAmbient ambientSelection;
         private SeriesAttributes sselection;
@@ -65,7 +65,7 @@ namespace ChartFX.WinForms.Internal.UI
         /// <exclude />
         public SeriesEditorPanel(ResourceSet rmCommands)
         {
-            rm = rmCommands;
+            resourceSet = rmCommands;
         }
 
         /// <exclude />
@@ -128,7 +128,7 @@ namespace ChartFX.WinForms.Internal.UI
         {
             SuspendLayout();
             
-            ResourceContext resources = new ResourceContext(rm, typeof(SeriesEditorPanel));
+            ResourceContext resources = new ResourceContext(resourceSet, typeof(SeriesEditorPanel));
             CommandCollection commands = chart.Commands;
             
             this.lbBorderColor = OptionsDialog.CreateLabel(resources, "lbBorderColor");
@@ -423,19 +423,19 @@ namespace ChartFX.WinForms.Internal.UI
 
         private void GetGalleryProperties()
         {
-            IGalleryType igt;
-            IGalleryTypeEx igt2;
-            int ig;
+            IGalleryType galleryType;
+            IGalleryTypeEx galleryTypeEx;
+            int galleryIndex;
             if ((int) gallery <= 20)
             {
-                chart.AllSeries.GetGalleryTypes(gallery, out igt, out igt2);
-                ig = (int) gallery;
+                chart.AllSeries.GetGalleryTypes(gallery, out galleryType, out galleryTypeEx);
+                galleryIndex = (int) gallery;
             }
             else
             {
-                igt = chart.Extensions.FindGalleryType((int) gallery, out ig);
+                galleryType = chart.Extensions.FindGalleryType((int) gallery, out galleryIndex);
             }
-            properties = igt.GetProperties(ig);
+            properties = galleryType.GetProperties(galleryIndex);
         }
         private void ApplyPropertyStatus()
         {
