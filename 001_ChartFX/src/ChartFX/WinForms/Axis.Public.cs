@@ -166,14 +166,14 @@ namespace ChartFX.WinForms {
       // though cachedScaleData.AdjustRange may change minValue and dataMax.
       bool inv = minValue > dataMax || (styles & AxisStyles.Inverted) != 0;
       if (inv)
-        ChartUtilities.Exchange(ref minValue, ref dataMax);
+        ChartUtilities.Swap(ref minValue, ref dataMax);
 
       CacheScaleData(Ambient.ScaleInfo);
 
       cachedScaleData.AdjustRange(ref minValue, ref dataMax);
 
       if (inv)
-        ChartUtilities.Exchange(ref minValue, ref dataMax);
+        ChartUtilities.Swap(ref minValue, ref dataMax);
       Repaint(repaintFlags | RepaintFlags.REINIT_PAINTER);
 
     }

@@ -341,7 +341,7 @@ namespace ChartFX.WinForms
 			switch (commandID) 
 			{
 				case CommandId.Font:
-					Font = ChartUtilities.PickFont(Font, ref bRefresh);
+					Font = ChartUtilities.ChooseFont(Font, ref bRefresh);
 					break;
 				case CommandId.Options:
 					// Opening the dialog or the title editor does its own refresh, so the chart is

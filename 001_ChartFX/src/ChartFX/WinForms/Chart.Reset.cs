@@ -128,11 +128,11 @@ namespace ChartFX.WinForms
             {
                 if (disposing)
                 {
-                    ChartUtilities.TryDispose(Background);
+                    ChartUtilities.DisposeObject(Background);
                     Background = null;
-                    ChartUtilities.TryDispose(Border);
+                    ChartUtilities.DisposeObject(Border);
                     Border = null;
-                    ChartUtilities.TryDispose(adornment);
+                    ChartUtilities.DisposeObject(adornment);
                     adornment = null;
                 }
                 else
@@ -164,7 +164,7 @@ namespace ChartFX.WinForms
             if ((flags & ChartDefaults.DataSource) != 0)
             {
                 if (disposing)
-                    ChartUtilities.TryDispose(dataSourceConfig);
+                    ChartUtilities.DisposeObject(dataSourceConfig);
                 dataSourceConfig = null;
             }
             if (frame != null)
@@ -429,15 +429,15 @@ namespace ChartFX.WinForms
             // are swapped first.
             if (chartLayout.m_bHorizontal)
             {
-                ChartUtilities.Exchange(ref x1, ref y1);
-                ChartUtilities.Exchange(ref x2, ref y2);
+                ChartUtilities.Swap(ref x1, ref y1);
+                ChartUtilities.Swap(ref x2, ref y2);
             }
             // The corners are ordered so that x1/x2 and y1/y2 follow the direction of the axes;
             // the comparison is reversed in horizontal mode.
             if (chartLayout.m_bHorizontal ? x1 < x2 : x1 > x2)
-                ChartUtilities.Exchange(ref x1, ref x2);
+                ChartUtilities.Swap(ref x1, ref x2);
             if (chartLayout.m_bHorizontal ? y1 < y2 : y1 > y2)
-                ChartUtilities.Exchange(ref y1, ref y2);
+                ChartUtilities.Swap(ref y1, ref y2);
 
             // All the axis zooms are grouped in one update, so the chart redraws once at EndUpdate
             // rather than once per axis.

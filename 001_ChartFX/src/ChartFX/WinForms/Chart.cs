@@ -153,7 +153,7 @@ namespace ChartFX.WinForms
 
 		internal static object GetResourceValue (string name, bool ignoreCase)
 		{
-			return ChartUtilities.GetResourceObject (resourceSet, name, ignoreCase);
+			return ChartUtilities.GetResource (resourceSet, name, ignoreCase);
 		}
 
 		private static ChartFX.WinForms.Internal.Palette DefaultPalette
@@ -242,12 +242,12 @@ namespace ChartFX.WinForms
 			}
 			((IDisposable)xAxes).Dispose ();
 			((IDisposable)panes).Dispose ();
-			ChartUtilities.TryDispose (toolBar);
-			ChartUtilities.TryDispose (bottomToolBar);
-			ChartUtilities.TryDispose (legendPanel);
-			ChartUtilities.TryDispose (grid);
-			ChartUtilities.TryDispose (highlightAttributes);
-			ChartUtilities.TryDispose (printer);
+			ChartUtilities.DisposeObject (toolBar);
+			ChartUtilities.DisposeObject (bottomToolBar);
+			ChartUtilities.DisposeObject (legendPanel);
+			ChartUtilities.DisposeObject (grid);
+			ChartUtilities.DisposeObject (highlightAttributes);
+			ChartUtilities.DisposeObject (printer);
 		}
 
 		[EditorBrowsable (EditorBrowsableState.Never)]

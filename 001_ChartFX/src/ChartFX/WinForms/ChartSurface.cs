@@ -682,7 +682,7 @@ namespace ChartFX.WinForms
 				return;
 
 			if (this.scaleInfo.m_bHorizontal)
-				ChartUtilities.Exchange(ref x, ref y);
+				ChartUtilities.Swap(ref x, ref y);
 
 			text = string.Format(this.core.Culture, "{0}, {1}",
 				this.core.AxisX.GetActiveFormat().FormatNumber(this.core.AxisX.PixelToValue(x)),

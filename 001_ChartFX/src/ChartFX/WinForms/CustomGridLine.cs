@@ -385,7 +385,7 @@ namespace ChartFX.WinForms
 			switch(commandId)
 			{
 			case CommandId.Font:
-				Font=ChartUtilities.PickFont( Font, ref bRefresh );
+				Font=ChartUtilities.ChooseFont( Font, ref bRefresh );
 				break;
 			case CommandId.TextColor:
 			{

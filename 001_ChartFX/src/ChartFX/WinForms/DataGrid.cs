@@ -679,7 +679,7 @@ namespace ChartFX.WinForms
         series *= 2;
 
       if (isVertical)
-        ChartUtilities.Exchange(ref point, ref series);
+        ChartUtilities.Swap(ref point, ref series);
 
       column = point + 1;
       row = this.showHeader ? series + 1 : series;
@@ -695,7 +695,7 @@ namespace ChartFX.WinForms
       point = this.GetColumnOffset(column - 1, false);
 
       if (isVertical)
-        ChartUtilities.Exchange(ref point, ref series);
+        ChartUtilities.Swap(ref point, ref series);
 
       // Rows are doubled for X/Y pairs. Halving turns a row back into a series; a header value of
       // -1 stays as it is.
@@ -1425,7 +1425,7 @@ namespace ChartFX.WinForms
 				case BarEvent.BestSize:
           {
             BarBestSize bispLok = (BarBestSize)param;
-            bool limitHeight = ChartUtilities.IsTopOrBottom(bispLok.nDockPos);
+            bool limitHeight = ChartUtilities.IsHorizontal(bispLok.nDockPos);
             bool limitWidth = ChartUtilities.IsVertical(bispLok.nDockPos);
 
             int w = bispLok.rTotal.Width;
@@ -1555,7 +1555,7 @@ namespace ChartFX.WinForms
     {
       CommandId id = (CommandId)e.nID;
       if (id == CommandId.Font)
-        Font = ChartUtilities.PickFont(Font, ref handled);
+        Font = ChartUtilities.ChooseFont(Font, ref handled);
       else if (id == CommandId.ToolLeft)
         Dock = (DockArea)e.nID2;
     }
@@ -2079,7 +2079,7 @@ namespace ChartFX.WinForms
       point = column;
 
       if (isVertical)
-        ChartUtilities.Exchange(ref series, ref point);
+        ChartUtilities.Swap(ref series, ref point);
 
       // With separate X values, even rows hold a series' X values and odd rows its Y values, so
       // the row is halved to get the series.
@@ -2387,8 +2387,8 @@ namespace ChartFX.WinForms
 
     private void SwapAxisStates()
     {
-      ChartUtilities.Exchange(ref horizontalState.padding, ref verticalState.padding);
-      ChartUtilities.Exchange(ref horizontalState.TotalCount, ref verticalState.TotalCount);
+      ChartUtilities.Swap(ref horizontalState.padding, ref verticalState.padding);
+      ChartUtilities.Swap(ref horizontalState.TotalCount, ref verticalState.TotalCount);
 
       var iLegendItemCollection = verticalState.labels;
       verticalState.labels = horizontalState.labels;

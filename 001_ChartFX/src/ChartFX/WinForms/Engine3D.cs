@@ -508,13 +508,13 @@ namespace ChartFX.WinForms
             int bottom = to.y;
             if (to.y < from.y)
             {
-                ChartUtilities.Exchange(ref top, ref bottom);
+                ChartUtilities.Swap(ref top, ref bottom);
             }
             int left = from.x;
             int right = to.x;
             if (to.x < from.x)
             {
-                ChartUtilities.Exchange(ref left, ref right);
+                ChartUtilities.Swap(ref left, ref right);
             }
             int width = right - left;
             int height = bottom - top;
@@ -607,11 +607,11 @@ namespace ChartFX.WinForms
             }
             if (from.x > to.x)
             {
-                ChartUtilities.Exchange(ref from.x, ref to.x);
+                ChartUtilities.Swap(ref from.x, ref to.x);
             }
             if (from.z > to.z)
             {
-                ChartUtilities.Exchange(ref from.z, ref to.z);
+                ChartUtilities.Swap(ref from.z, ref to.z);
             }
             // When the box is upside down once the offsets are applied, y and the offsets swap and
             // change sign. The slant then stays on the same side.
@@ -1647,7 +1647,7 @@ namespace ChartFX.WinForms
                 RotateAround(ref to, centerX, centerY);
                 if (from.x > to.x)
                 {
-                    ChartUtilities.Exchange(ref from.x, ref to.x);
+                    ChartUtilities.Swap(ref from.x, ref to.x);
                 }
                 if (odd)
                 {
@@ -1771,7 +1771,7 @@ namespace ChartFX.WinForms
                     // After the swap, index already holds the next vertex.
                     if (inverted)
                     {
-                        ChartUtilities.Exchange(ref index, ref next);
+                        ChartUtilities.Swap(ref index, ref next);
                     }
                     FillSidePlane(pointed, plane, ref from, ref to, basePoints, topPoints, index, next);
                     if (horizontal)

@@ -146,7 +146,7 @@ namespace ChartFX.WinForms
             base.Dispose(disposing);
             this.ambientFont.Dispose();
             // Custom items are created lazily and may still be null here.
-            ChartUtilities.TryDispose(this.customItems);
+            ChartUtilities.DisposeObject(this.customItems);
         }
 
         private void RequestRepaint(RepaintFlags repaintFlags)
@@ -392,7 +392,7 @@ namespace ChartFX.WinForms
                     return;
 
                 case CommandId.Font:
-                    this.Font = ChartUtilities.PickFont(this.Font, ref handled);
+                    this.Font = ChartUtilities.ChooseFont(this.Font, ref handled);
                     return;
             }
         }
@@ -886,7 +886,7 @@ namespace ChartFX.WinForms
             // the spare space. It never shrinks below the measured item size. Row and column
             // counts must be nonzero here, and callers check this first.
             cellHeight = this.itemHeight;
-            if (ChartUtilities.IsTopOrBottom(base.Dock) || (this.contentLayout == ChartFX.WinForms.ContentLayout.Center))
+            if (ChartUtilities.IsHorizontal(base.Dock) || (this.contentLayout == ChartFX.WinForms.ContentLayout.Center))
             {
                 cellHeight = Math.Max(cellHeight, rect.Height / this.rowCount);
             }

@@ -476,7 +476,7 @@ namespace ChartFX.WinForms
                 snapshot.Dispose();
                 snapshot = null;
             }
-            ChartUtilities.TryDispose(container);
+            ChartUtilities.DisposeObject(container);
         }
 
         HitType IHitTestElement.HitType

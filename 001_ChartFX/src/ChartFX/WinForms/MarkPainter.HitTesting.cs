@@ -326,7 +326,7 @@ namespace ChartFX.WinForms
 					_u=this.m_xyWidth/(this.m_scaleInfo.m_nSideBySide*2);
 					_v=3;
 					if(this.m_scaleInfo.m_bHorizontal)
-						ChartUtilities.Exchange(ref _u,ref _v);
+						ChartUtilities.Swap(ref _u,ref _v);
 				}
 
 				rc=new System.Drawing.Rectangle(ma_markerPosition.X-_u,ma_markerPosition.Y-_v,_u*2,_v*2);

@@ -254,7 +254,7 @@ namespace ChartFX.WinForms {
 			}
 			// With two edge crossings, orders them so the one nearer the segment's start X comes
 			// first, keeping the output in drawing order from start to end.
-			if(count==2 && System.Math.Abs(points[0].X-segment.left)>System.Math.Abs(points[1].X-segment.left))ChartUtilities.Exchange(ref points[0], ref points[1]);
+			if(count==2 && System.Math.Abs(points[0].X-segment.left)>System.Math.Abs(points[1].X-segment.left))ChartUtilities.Swap(ref points[0], ref points[1]);
 			// The segment end is always appended after any edge crossings, so points needs room
 			// for up to three entries.
 			points[count].X=segment.right;

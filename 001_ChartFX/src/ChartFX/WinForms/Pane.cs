@@ -713,10 +713,10 @@ namespace ChartFX.WinForms
           ((Chart) ambient).BackColor = paletteColor;
         else if (this.backColor.IsFromAmbient)
         {
-          ((Chart) ambient).PlotAreaColor = ChartUtilities.ApplyAlpha((int) ((Chart) ambient).PlotAreaColor.A, ambient.GetPaletteColor(args.nID2));
+          ((Chart) ambient).PlotAreaColor = ChartUtilities.WithAlpha((int) ((Chart) ambient).PlotAreaColor.A, ambient.GetPaletteColor(args.nID2));
         }
         else
-          this.BackColor = ChartUtilities.ApplyAlpha((int) this.backColor.Get(null).A, paletteColor);
+          this.BackColor = ChartUtilities.WithAlpha((int) this.backColor.Get(null).A, paletteColor);
         break;
       default:
         args.bContinue = true;

@@ -160,7 +160,7 @@ namespace ChartFX.WinForms
 			ScaleInfoBase si = m_ambient.ScaleInfo;
 
 			if (si.m_bHorizontal)
-				ChartUtilities.Exchange(ref x, ref y);
+				ChartUtilities.Swap(ref x, ref y);
 
 			m_ambient.GetSeriesAxes(m_s, out axisX, out axisY);
 			double valueX = axisX.PixelToValue(si, x);
@@ -199,7 +199,7 @@ namespace ChartFX.WinForms
             ScaleInfoBase si = m_ambient.ScaleInfo;
 
 			if (si.m_bHorizontal)
-				ChartUtilities.Exchange(ref x, ref y);
+				ChartUtilities.Swap(ref x, ref y);
 
 			m_ambient.GetSeriesAxes(m_s, out axisX, out axisY);
 			pixelValue = axisX.PixelToValue(si, x) - dX;
@@ -329,7 +329,7 @@ namespace ChartFX.WinForms
 				{
 					Font font, fontOld;
 					fontOld = (Font)GetAttribute(AT.PointLabels_Font);
-					font = ChartUtilities.PickFont(fontOld, ref bRepaint);
+					font = ChartUtilities.ChooseFont(fontOld, ref bRepaint);
 					if (font != fontOld)
 						SetAttribute(AT.PointLabels_Font, font);
 					break;

@@ -164,10 +164,10 @@ namespace ChartFX.WinForms
 					Color clrForeground = this.TextColor;
 					// Only the palette colour is taken; the alpha of the current text colour is
 					// kept.
-					TextColor = ChartUtilities.ApplyAlpha((int) clrForeground.A, m_Ambient.GetPaletteColor(e.nID2));
+					TextColor = ChartUtilities.WithAlpha((int) clrForeground.A, m_Ambient.GetPaletteColor(e.nID2));
 					break;
 				case CommandId.Font:
-					Font = ChartUtilities.PickFont(this.Font, ref bRepaint);
+					Font = ChartUtilities.ChooseFont(this.Font, ref bRepaint);
 					break;
 				default:
 					e.bContinue = true;
@@ -577,7 +577,7 @@ namespace ChartFX.WinForms
 				var size = CalculateTextBounds(im, false);
 				// nWidth keeps the widest title seen so far across calls.
 				nWidth = Math.Max(nWidth, size.Width);
-				ChartUtilities.Deflate(ref rect, repaintFlag & flags, size.Height);
+				ChartUtilities.DeflateRectangle(ref rect, repaintFlag & flags, size.Height);
 			}
 		}
 		internal static RepaintFlags GetRepaintFlag(DockArea index)

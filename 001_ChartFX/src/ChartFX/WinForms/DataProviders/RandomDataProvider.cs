@@ -486,7 +486,7 @@ namespace ChartFX.WinForms.DataProviders
 				}
 
 				if (max < min)
-					ChartUtilities.Exchange(ref min, ref max);
+					ChartUtilities.Swap(ref min, ref max);
 
 				this.range = max - min;
 				this.max = max;

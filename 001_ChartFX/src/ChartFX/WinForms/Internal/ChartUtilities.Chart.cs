@@ -10,12 +10,6 @@ namespace ChartFX.WinForms
 	/// <summary>The helpers of the chart control and its draw surface.</summary>
 	internal static partial class ChartUtilities
 	{
-		/// <summary>An object of the chart's resources; null when the set holds none under that name.</summary>
-		public static object GetResourceObject(ResourceSet resourceSet, string name, bool ignoreCase)
-		{
-			return GetResource(resourceSet, name, ignoreCase);
-		}
-
 		/// <summary>Releases a font: disposed when dispose is true (a font the chart made itself), and cleared.</summary>
 		public static void ReleaseFont(ref Font font, bool dispose)
 		{

@@ -7,12 +7,6 @@ namespace ChartFX.WinForms
 	/// <summary>The helpers of the legend box and the data grid.</summary>
 	internal static partial class ChartUtilities
 	{
-		/// <summary>Disposes the object when it is disposable; null is left alone.</summary>
-		public static void TryDispose(object obj)
-		{
-			DisposeObject(obj);
-		}
-
 		/// <summary>The number of clicks of a mouse press (2 for a double click).</summary>
 		public static int GetClickCount(MouseEventArgs e)
 		{

@@ -39,11 +39,6 @@ namespace ChartFX.WinForms
 			b = t;
 		}
 
-		public static void Exchange<T>(ref T a, ref T b)
-		{
-			Swap(ref a, ref b);
-		}
-
 		/// <summary>Hands back the rectangle worked on as the result.</summary>
 		public static void CopyRectangle(out Rectangle result, ref Rectangle worked)
 		{
@@ -143,12 +138,6 @@ namespace ChartFX.WinForms
 			return !IsHorizontal(dock);
 		}
 
-		/// <summary>True for a top or bottom dock.</summary>
-		public static bool IsTopOrBottom(DockArea dock)
-		{
-			return IsHorizontal(dock);
-		}
-
 		// The sides of a rectangle as repaint flags: one bit a dock side, 1 << DockArea (see Title.GetRepaintFlag).
 		private const int SideBottom = 1 << (int)DockArea.Bottom;
 		private const int SideLeft = 1 << (int)DockArea.Left;
@@ -173,11 +162,6 @@ namespace ChartFX.WinForms
 			}
 			if ((s & SideBottom) != 0)
 				rect.Height -= size;
-		}
-
-		public static void Deflate(ref Rectangle rect, RepaintFlags sides, int size)
-		{
-			DeflateRectangle(ref rect, sides, size);
 		}
 
 		/// <summary>Sets the margin of each side the flags name (margins kept as left, top, right, bottom in
@@ -207,16 +191,6 @@ namespace ChartFX.WinForms
 			int cx = rect.X + rect.Width / 2;
 			int cy = rect.Y + rect.Height / 2;
 			rect = new Rectangle(cx - rect.Height / 2, cy - rect.Width / 2, rect.Height, rect.Width);
-		}
-
-		public static Color ApplyAlpha(int alpha, Color color)
-		{
-			return WithAlpha(alpha, color);
-		}
-
-		public static Font PickFont(Font font, ref bool ok)
-		{
-			return ChooseFont(font, ref ok);
 		}
 
 		public static double DateToValue(DateTime date)
