@@ -190,7 +190,7 @@ namespace ChartFX.WinForms
         /// <param name="index">The zero-based index of the location where item will be inserted.</param>
         /// <param name="item">The item to insert.</param>
         /// <exception cref="ArgumentOutOfRangeException">index is not valid.</exception>
-        new public void Insert(int index,string item)
+        new public void Insert(int index,CustomGridLine item)
         {
             base.Insert(index,item);
         }
