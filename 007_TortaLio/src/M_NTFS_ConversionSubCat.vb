@@ -333,7 +333,7 @@ Public Class M_NTFS_ConversionSubCat
         'ByVal pFormName As String) As Boolean
         'Class: clsMNotesConversionSubCategory()
         '-----------------------------------------------------------------------------------
-        Call Me.pclsMNTFSConversionSubCat.gf_SaveRecord(Me.sFinSubCategoryCode, Me.cboNTFSConversion, Me.cboSubCategory, Me.txtSubCategoryCode, Me.txtDescription, Me.Name)
+        If Not Me.pclsMNTFSConversionSubCat.gf_SaveRecord(Me.sFinSubCategoryCode, Me.cboNTFSConversion, Me.cboSubCategory, Me.txtSubCategoryCode, Me.txtDescription, Me.Name) Then Return
         '-----------------------------------------------------------------------------------
         '   Reset mblnDirty after saving.
         '-----------------------------------------------------------------------------------
