@@ -94,18 +94,17 @@ Partial Public Class clsMAutomationNTFSTemplateSetup
                                             Next
                                         End If
 
-
-                                        ' When a lookup adds nothing at the current level, jumping
-                                        ' to 13 ends the walk early. Level 13 is also the marker
-                                        ' used below for codes added outside the chain.
-                                        Dim row_intFormula4Selection As DataRow() = tblFindFormula1.Select("RowIndex='" & CStr(row_intFormula2) & "'")
-                                        If row_intFormula4Selection.Length > 0 Then
-                                            row_intFormula2 += 1
-                                        Else
-                                            row_intFormula2 = 13
-                                        End If
-
                                     Next
+
+                                    ' When no code of the previous level adds anything at the
+                                    ' current level, jumping to 13 ends the walk. Level 13 is
+                                    ' also the marker used below for codes added outside the chain.
+                                    Dim row_intFormula4Selection As DataRow() = tblFindFormula1.Select("RowIndex='" & CStr(row_intFormula2) & "'")
+                                    If row_intFormula4Selection.Length > 0 Then
+                                        row_intFormula2 += 1
+                                    Else
+                                        row_intFormula2 = 13
+                                    End If
 
                                 Else
                                     row_intFormula2 = 13

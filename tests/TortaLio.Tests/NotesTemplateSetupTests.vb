@@ -65,4 +65,32 @@ Public Class NotesTemplateSetupTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RowTotalCheckFollowsEveryCodeOfALevelToASourceThatDependsOnTheRow()
+        ' Codes 2 and 3 refer to row 1; only 3 is referred to in turn (by 4), and 5 refers to 4.
+        ' Row 1 refers to 5, so a row-total line of S naming D as its source is invalid.
+        Dim dsRowTotal As New DataSet
+        dsRowTotal.Tables.Add(Table("SubCatCode,SubTranxCode,SourceSubCatCode", "S,T,D"))
+        Dim tblErrorLog As DataTable = Table("ColumnIndex,RowCode,OriWorksheet,ErrorMsg")
+        Dim args As Object() = {Table("Row_Values,SubCatCode,SubTranxCode,Fin_Notes_SubCategory_Code,Fin_Notes_SubTranx_Code", "Formula2,S,T,1,9"), tblErrorLog, "RowTotal", _
+            Table("Fin_Notes_SubCategory_Code,Fin_Notes_SubTranx_Code,Fin_Other_ColumnCode,Fin_Other_RowCode,ExtraType", "2,9,1,9,Formula2", "3,9,1,9,Formula2", "4,9,3,9,Formula2", "5,9,4,9,Formula2", "1,9,5,9,Formula2"), _
+            New DataTable, Table("Fin_Notes_SubCategory_Code,Code", "1,S", "5,D"), Table("Fin_Notes_SubTranx_Code,Code", "9,T"), dsRowTotal}
+
+        Dim mthValidate As MethodInfo = GetType(TortaLio.clsMAutomationNTFSTemplateSetup).GetMethod("gf_ValidatedImportDesignRowTotalExcel", BindingFlags.NonPublic Or BindingFlags.Instance)
+
+        Assert.False(CBool(mthValidate.Invoke(New TortaLio.clsMAutomationNTFSTemplateSetup, args)))
+        Assert.Equal(1, tblErrorLog.Rows.Count)
+    End Sub
+
+    Private Shared Function Table(ByVal sColumns As String, ByVal ParamArray sRows As String()) As DataTable
+        Dim tbl As New DataTable
+        For Each sColumn As String In sColumns.Split(","c)
+            tbl.Columns.Add(sColumn)
+        Next
+        For Each sRow As String In sRows
+            tbl.Rows.Add(sRow.Split(","c))
+        Next
+        Return tbl
+    End Function
+
 End Class
