@@ -34,7 +34,7 @@ Public Class Rpt_JrSegmentValidation
 
     Private Sub Rpt_JrSegmentValidation_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim result As Boolean
-        result = gf_ValidateAllowViewForm("COAMappingRpt", UserGroupId, False)
+        result = gf_ValidateAllowViewForm("JrEntryErrorTrack", UserGroupId, False)
         If result = False Then
             Me.Close()
             Exit Sub
