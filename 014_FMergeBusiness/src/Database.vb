@@ -170,8 +170,8 @@ Public Class clsCOA_LevelFive
     ''' <summary>
     ''' Renames one entity's account code in every table that stores it by value, keyed on entity
     ''' and group. A table left out of this list keeps the old code and stops matching the renamed
-    ''' import row, as in the join in gf_RetrieveRecord. If any statement throws, the statements
-    ''' after it do not run.
+    ''' import row, as in the join in gf_RetrieveRecord. All statements run in one transaction: if
+    ''' any statement throws, the ones before it are rolled back and the error is shown.
     ''' </summary>
     Public Overloads Function gf_SaveRecord(ByRef sEntityCode As String, ByRef sAccSource As String, ByRef sNewAccSourceCode As String, ByRef sNewDescription As String) As Boolean
         Try
@@ -184,23 +184,24 @@ Public Class clsCOA_LevelFive
 
             sNewDescription = Trim(sNewDescription)
 
+            gf_BeginTrans()
 
             ' Only the import table gets the new description; every other statement changes the
             ' code alone.
             cSql = "UPDATE Trx_COAImport_TB SET AccSource =@NewAccSource, Description=@NewDescription WHERE AccSource=@AccSource AND EntityCode=@EntityCode AND GroupCode='" & GroupId & "'"
-            gf_ExecuteStoredProcedure(CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
+            gf_ExecuteStoredProcedure(True, CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
 
             cSql = "UPDATE Trx_COAMap SET AccSource =@NewAccSource WHERE AccSource=@AccSource AND EntityCode=@EntityCode AND GroupCode='" & GroupId & "'"
-            gf_ExecuteStoredProcedure(CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
+            gf_ExecuteStoredProcedure(True, CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
 
             cSql = "UPDATE Trx_TBImport SET AccSource =@NewAccSource WHERE AccSource=@AccSource AND EntityCode=@EntityCode AND GroupCode='" & GroupId & "'"
-            gf_ExecuteStoredProcedure(CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
+            gf_ExecuteStoredProcedure(True, CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
 
             cSql = "UPDATE Trx_Associate_TBImport SET AccSource =@NewAccSource WHERE AccSource=@AccSource AND EntityCode=@EntityCode AND GroupCode='" & GroupId & "'"
-            gf_ExecuteStoredProcedure(CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
+            gf_ExecuteStoredProcedure(True, CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
 
             cSql = "UPDATE Trx_TBImport_Budget SET AccSource =@NewAccSource WHERE AccSource=@AccSource AND EntityCode=@EntityCode AND GroupCode='" & GroupId & "'"
-            gf_ExecuteStoredProcedure(CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
+            gf_ExecuteStoredProcedure(True, CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
 
             ' The four rule-detail columns are updated by separate statements, so each one changes
             ' only the column that held the old code. A detail row with the old code in both
@@ -208,36 +209,39 @@ Public Class clsCOA_LevelFive
             cSql = "UPDATE M_ConvertingRule_Setup_Detail SET     M_ConvertingRule_Setup_Detail.Ori_AccCode = @NewAccSource FROM M_ConvertingRule_Setup_Main A WITH (NOLOCK) INNER JOIN M_ConvertingRule_Setup_Detail B WITH (NOLOCK) ON " & _
                  "     A.Fin_ConvertingRuleCode = B.Fin_ConvertingRuleCode WHERE GroupCode = '" & GroupId & "' AND EntityCode = @EntityCode AND " & _
                  "      Ori_AccCode = @AccSource"
-            gf_ExecuteStoredProcedure(CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
+            gf_ExecuteStoredProcedure(True, CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
 
             cSql = "UPDATE M_ConvertingRule_Setup_Detail SET     M_ConvertingRule_Setup_Detail.DebitRevised_AccCode = @NewAccSource FROM M_ConvertingRule_Setup_Main A WITH (NOLOCK) INNER JOIN M_ConvertingRule_Setup_Detail B WITH (NOLOCK) ON " & _
                  "     A.Fin_ConvertingRuleCode = B.Fin_ConvertingRuleCode WHERE GroupCode = '" & GroupId & "' AND EntityCode = @EntityCode AND " & _
                  "      DebitRevised_AccCode = @AccSource"
-            gf_ExecuteStoredProcedure(CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
+            gf_ExecuteStoredProcedure(True, CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
 
             cSql = "UPDATE M_ConvertingRule_Setup_Detail SET     M_ConvertingRule_Setup_Detail.CreditRevised_AccCode = @NewAccSource FROM M_ConvertingRule_Setup_Main A WITH (NOLOCK) INNER JOIN M_ConvertingRule_Setup_Detail B WITH (NOLOCK) ON " & _
                  "     A.Fin_ConvertingRuleCode = B.Fin_ConvertingRuleCode WHERE GroupCode = '" & GroupId & "' AND EntityCode = @EntityCode AND " & _
                  "      CreditRevised_AccCode = @AccSource"
-            gf_ExecuteStoredProcedure(CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
+            gf_ExecuteStoredProcedure(True, CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
 
             cSql = "UPDATE M_ConvertingRule_Setup_Detail SET     M_ConvertingRule_Setup_Detail.OffSet_AccCode = @NewAccSource FROM M_ConvertingRule_Setup_Main A WITH (NOLOCK) INNER JOIN M_ConvertingRule_Setup_Detail B WITH (NOLOCK) ON " & _
                  "     A.Fin_ConvertingRuleCode = B.Fin_ConvertingRuleCode WHERE GroupCode = '" & GroupId & "' AND EntityCode = @EntityCode AND " & _
                  "      OffSet_AccCode = @AccSource"
-            gf_ExecuteStoredProcedure(CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
+            gf_ExecuteStoredProcedure(True, CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
 
 
             ' Rounding-difference codes in both default tables also refer to the account and must
             ' follow the rename.
             cSql = "UPDATE Trx_AdvanceTBConverter_Default SET RoundingDiffCode =@NewAccSource WHERE RoundingDiffCode=@AccSource AND EntityCode=@EntityCode AND " & _
                    "      GroupCode='" & GroupId & "'"
-            gf_ExecuteStoredProcedure(CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
+            gf_ExecuteStoredProcedure(True, CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
 
             cSql = "UPDATE Trx_JointVentureFormatTB_Default SET RoundingDiffCode =@NewAccSource WHERE RoundingDiffCode=@AccSource AND EntityCode=@EntityCode AND " & _
                    "      GroupCode='" & GroupId & "'"
-            gf_ExecuteStoredProcedure(CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
+            gf_ExecuteStoredProcedure(True, CommandType.Text, cSql, lf_AccountParameters(sEntityCode, sAccSource, sNewAccSourceCode, sNewDescription))
+            gf_CommitTrans()
+            Return True
 
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, False)
+            gf_RollbackTrans()
+            gclsError.gf_ErrorHandler(ex)
             Exit Try
         End Try
     End Function
