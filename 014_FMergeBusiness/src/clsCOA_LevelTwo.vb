@@ -254,6 +254,7 @@ ExitHere:
             gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sStoredProcedure, _
                 New SqlClient.SqlParameter() {lParamGroupSerID, lParamGroupCode, lParamLevelTwoCode, _
                 lParamDescription, lParamLevelOneCode, lParamLoginID, IIf(sFinCode = "", lParamReturnCode, Nothing)})
+            gf_SaveRecord = True
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex)
