@@ -494,7 +494,7 @@ Partial Public Class clsImportGroup
                         lParamGroupCode.Value = gCompanyCode
                         lParamDescription.Value = sCOADesc
 
-                        lParamCOA_LevelOne_Code.Value = pf_RetrieveCOALevelTwo(lDataset, sImportedFinCOACode, .Rows(i).Item("COA_LevelOne_Code"), .Rows(i).Item("LevelOne_Desc"))
+                        lParamCOA_LevelOne_Code.Value = pf_RetrieveCOALevelOne(.Rows(i).Item("COA_LevelOne_Code"), .Rows(i).Item("LevelOne_Desc"))
                         lParamCOA_LevelTwo_Code.Value = sCOACode
                         lParamLoginId.Value = gLoginId
 
