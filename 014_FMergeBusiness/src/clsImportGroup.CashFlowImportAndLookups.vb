@@ -396,14 +396,15 @@ Partial Public Class clsImportGroup
     ''' </summary>
     Private Function pf_RetrieveCOALevelTwo(ByRef lDataset As DataSet, ByRef sImportedFinCOACode As String, ByRef sFinCOACode As String, ByRef sFinCOADesc As String) As String
         Dim sSQLCmd As String
+        Dim lDSDetails As DataSet
 
         Try
             sSQLCmd = "SELECT Fin_COA_LevelTwo_Code FROM M_COA_LevelTwo WITH (NOLOCK) WHERE Description ='" & Replace(sFinCOADesc, "'", "''") & "' AND " & _
             "COA_LevelTwo_Code ='" & Replace(sFinCOACode, "'", "''") & "' AND GroupCode= '" & gCompanyCode & "'"
-            lDataset = gf_ExecuteDataset(sSQLCmd)
+            lDSDetails = gf_ExecuteDataset(sSQLCmd)
 
-            If lDataset.Tables(0).Rows.Count > 0 Then
-                Return lDataset.Tables(0).Rows(0).Item("Fin_COA_LevelTwo_Code")
+            If lDSDetails.Tables(0).Rows.Count > 0 Then
+                Return lDSDetails.Tables(0).Rows(0).Item("Fin_COA_LevelTwo_Code")
             Else
                 Return pf_InsertCOALevelTwo(lDataset, sImportedFinCOACode, sFinCOACode, sFinCOADesc)
             End If
