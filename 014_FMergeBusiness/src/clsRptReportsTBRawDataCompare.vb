@@ -98,7 +98,7 @@ Public Class clsRptReportsTBRawDataCompare
                 Exit Function
             End If
             If strCompareVerOne = strCompareVerTwo Then
-                ErrorProvider.SetError(cboCompareVerOne, clsError.resourcesError.GetString("Then"))
+                ErrorProvider.SetError(cboCompareVerOne, clsError.resourcesError.GetString("ErrCompareVer1SameVer2"))
                 gf_Validate = False
                 Exit Function
             End If

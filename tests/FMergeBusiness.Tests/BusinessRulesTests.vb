@@ -135,6 +135,21 @@ Public Class BusinessRulesTests
     End Sub
 
     <Fact>
+    Public Sub TBRawDataCompareNamesTheClashOfTheTwoCompareVersions()
+        Dim dt As New DataTable
+        dt.Columns.Add("ParameterID") : dt.Columns.Add("Description")
+        dt.Rows.Add("1", "Actual") : dt.Rows.Add("2", "Budget")
+        Dim cbo(4) As DrateTix.FMerge_LookUp
+        For i As Integer = 0 To 4
+            cbo(i) = New DrateTix.FMerge_LookUp With {.LookupDataBinding = dt, .ReturnValue = "Description", .Text = If(i = 1, "Actual", "Budget")}
+        Next
+        Dim objError As New ErrorProvider
+
+        Assert.False(New clsRptReportsTBRawDataCompare().gf_Validate(objError, Nothing, cbo(0), cbo(1), cbo(2), cbo(3), cbo(4)))
+        Assert.Equal("Compare version 1 cannot be the same as compare version 2.", objError.GetError(cbo(2)))
+    End Sub
+
+    <Fact>
     Public Sub UnknownMessageKeyIsShownAsTheKey()
         Assert.Equal("[?:NoSuchMessage]", clsError.resourcesError.GetString("NoSuchMessage"))
     End Sub
