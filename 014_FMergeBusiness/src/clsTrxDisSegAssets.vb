@@ -219,6 +219,7 @@ Public Class clsTrxDisSegAssets
             Call SaveImportRecord(sImportCode, dgvDetails, sImportRate)
             gf_SaveRecord = True
         Catch ex As Exception
+            clsConnection.gf_RollbackTrans()
             gclsError.gf_ErrorHandler(ex, True)
         End Try
 
@@ -234,8 +235,10 @@ Public Class clsTrxDisSegAssets
         Dim prmForexImportCredit As New SqlClient.SqlParameter("@Forex_ImportCredit", SqlDbType.Decimal)
         Dim spType As String
         ' This removes every asset row stored under the segment code, whatever its country or
-        ' period, so the loop below must re-insert the full set from the grid.
+        ' period, so the loop below must re-insert the full set from the grid. The delete and the
+        ' inserts share one transaction, which gf_SaveRecord rolls back when any of them fails.
         Dim sSQL As String = "DELETE FROM Trx_COA_SegmentDiscontinue_Assets WHERE Fin_SegmentCode ='" & Replace(sImportCode, "'", "''") & "'"
+        clsConnection.gf_BeginTrans()
         clsConnection.gf_ExecuteDataset(sSQL)
         spType = "Finproc_Trx_COA_SegmentDiscontinue_AssetsInsert"
         ' The code is passed as text to an Int parameter, so it must hold a whole number.
@@ -253,7 +256,7 @@ Public Class clsTrxDisSegAssets
             ' on a debit of 200 stores 300.
             prmForexImportDebit.Value = CDbl(sImportRate) * prmImportDebit.Value
             prmForexImportCredit.Value = CDbl(sImportRate) * prmImportCredit.Value
-            clsConnection.gf_ExecuteStoredProcedure(CommandType.StoredProcedure, spType, _
+            clsConnection.gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, spType, _
                            prmSegmentCode, _
                            prmCountryCode, _
                            prmImportDebit, _
@@ -262,6 +265,7 @@ Public Class clsTrxDisSegAssets
                            prmForexImportDebit, _
                            prmForexImportCredit)
         Next
+        clsConnection.gf_CommitTrans()
 
     End Sub
 
