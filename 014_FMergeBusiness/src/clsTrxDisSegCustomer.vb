@@ -222,6 +222,7 @@ Public Class clsTrxDisSegCustomer
             gf_SaveRecord = True
 
         Catch ex As Exception
+            gf_RollbackTrans()
             gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
@@ -237,8 +238,10 @@ Public Class clsTrxDisSegCustomer
         Dim Param7 As New SqlClient.SqlParameter("@Forex_ImportCredit", SqlDbType.Decimal)
 
         ' Saving replaces the segment's whole customer set. Every country row is then reinserted,
-        ' including rows with zero amounts.
+        ' including rows with zero amounts, in one transaction with the delete, which
+        ' gf_SaveRecord rolls back when any statement fails.
         sSQL = "DELETE FROM Trx_COA_SegmentDiscontinue_Customer WHERE Fin_SegmentCode ='" & SqlText(sImportCode) & "'"
+        gf_BeginTrans()
         gf_ExecuteDataset(sSQL)
         sSP = "Finproc_Trx_COA_SegmentDiscontinue_CustomerInsert"
         ' The segment and country parameters are typed Int, so both codes must be numeric strings.
@@ -251,15 +254,16 @@ Public Class clsTrxDisSegCustomer
 
                 ' The rate applies to every row. A rate of 1.25 on a debit of 200 stores a foreign
                 ' debit of 250. If the rate is not numeric, CDbl throws, and gf_SaveRecord's
-                ' handler catches it.
+                ' handler catches it and rolls back.
                 Param5.Value = CDbl(sImportRate)
                 Param6.Value = CDbl(sImportRate) * Param3.Value
                 Param7.Value = CDbl(sImportRate) * Param4.Value
 
 
-                gf_ExecuteStoredProcedure(CommandType.StoredProcedure, sSP, Param1, Param2, Param3, Param4, Param5, Param6, Param7)
+                gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sSP, Param1, Param2, Param3, Param4, Param5, Param6, Param7)
             Next
         End With
+        gf_CommitTrans()
     End Sub
 
     Private Function SqlText(ByVal sValue As String) As String
