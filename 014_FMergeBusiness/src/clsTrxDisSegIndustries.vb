@@ -203,6 +203,7 @@ Public Class clsTrxDisSegIndustries
             SaveImportRecord(sImportCode, dgvDetails, sImportRate)
             gf_SaveRecord = True
         Catch ex As Exception
+            gf_RollbackTrans()
             gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
@@ -219,9 +220,11 @@ Public Class clsTrxDisSegIndustries
         Dim sForex_ImportDebit As New SqlParameter("@Forex_ImportDebit", SqlDbType.Decimal)
         Dim sForex_ImportCredit As New SqlParameter("@Forex_ImportCredit", SqlDbType.Decimal)
         ' Every industry row for this segment is removed before the grid rows are inserted. Saving
-        ' therefore replaces the whole set, and a row left out of the grid is dropped.
+        ' therefore replaces the whole set, and a row left out of the grid is dropped. The delete and
+        ' the inserts share one transaction, which gf_SaveRecord rolls back when any of them fails.
         Dim sSQLCmd = "DELETE FROM Trx_COA_SegmentDiscontinue_Industries WHERE Fin_SegmentCode ='" & SqlQuote(sImportCode) & "'"
 
+        gf_BeginTrans()
         gf_ExecuteDataset(sSQLCmd)
         sStoredProcedureName = "Finproc_Trx_COA_SegmentDiscontinue_IndustriesInsert"
         ' The segment code is bound once to an Int parameter and shared by every insert in the
@@ -243,7 +246,7 @@ Public Class clsTrxDisSegIndustries
                     sForex_ImportDebit.Value = CDbl(sImportRate) * CDbl(sImportDebit.Value)
                     sForex_ImportCredit.Value = CDbl(sImportRate) * CDbl(sImportCredit.Value)
 
-                    Call gf_ExecuteStoredProcedure(CommandType.StoredProcedure, _
+                    Call gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, _
                                                   sStoredProcedureName, _
                                                   sFin_SegmentCode, _
                                                   sFin_IndustriesCode, _
@@ -255,6 +258,7 @@ Public Class clsTrxDisSegIndustries
                 Next
             End If
         End With
+        gf_CommitTrans()
     End Sub
 
     Private Shared Function SqlQuote(ByVal sValue As String) As String
