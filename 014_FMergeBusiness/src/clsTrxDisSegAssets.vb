@@ -216,7 +216,9 @@ Public Class clsTrxDisSegAssets
 
     Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As DrateTix.FMerge_DataGridViewEntry, ByRef sImportRate As String) As Boolean
         Try
+            clsConnection.gf_BeginTrans()
             Call SaveImportRecord(sImportCode, dgvDetails, sImportRate)
+            clsConnection.gf_CommitTrans()
             gf_SaveRecord = True
         Catch ex As Exception
             clsConnection.gf_RollbackTrans()
@@ -236,9 +238,8 @@ Public Class clsTrxDisSegAssets
         Dim spType As String
         ' This removes every asset row stored under the segment code, whatever its country or
         ' period, so the loop below must re-insert the full set from the grid. The delete and the
-        ' inserts share one transaction, which gf_SaveRecord rolls back when any of them fails.
+        ' inserts share gf_SaveRecord's transaction, which it rolls back when any of them fails.
         Dim sSQL As String = "DELETE FROM Trx_COA_SegmentDiscontinue_Assets WHERE Fin_SegmentCode ='" & Replace(sImportCode, "'", "''") & "'"
-        clsConnection.gf_BeginTrans()
         clsConnection.gf_ExecuteDataset(sSQL)
         spType = "Finproc_Trx_COA_SegmentDiscontinue_AssetsInsert"
         ' The code is passed as text to an Int parameter, so it must hold a whole number.
@@ -265,7 +266,6 @@ Public Class clsTrxDisSegAssets
                            prmForexImportDebit, _
                            prmForexImportCredit)
         Next
-        clsConnection.gf_CommitTrans()
 
     End Sub
 

@@ -218,7 +218,9 @@ Public Class clsTrxDisSegCustomer
 
     Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef sImportRate As String) As Boolean
         Try
+            gf_BeginTrans()
             SaveImportRecord(sImportCode, dgvDetails, sImportRate)
+            gf_CommitTrans()
             gf_SaveRecord = True
 
         Catch ex As Exception
@@ -238,10 +240,9 @@ Public Class clsTrxDisSegCustomer
         Dim Param7 As New SqlClient.SqlParameter("@Forex_ImportCredit", SqlDbType.Decimal)
 
         ' Saving replaces the segment's whole customer set. Every country row is then reinserted,
-        ' including rows with zero amounts, in one transaction with the delete, which
-        ' gf_SaveRecord rolls back when any statement fails.
+        ' including rows with zero amounts, in gf_SaveRecord's transaction with the delete, which
+        ' it rolls back when any statement fails.
         sSQL = "DELETE FROM Trx_COA_SegmentDiscontinue_Customer WHERE Fin_SegmentCode ='" & SqlText(sImportCode) & "'"
-        gf_BeginTrans()
         gf_ExecuteDataset(sSQL)
         sSP = "Finproc_Trx_COA_SegmentDiscontinue_CustomerInsert"
         ' The segment and country parameters are typed Int, so both codes must be numeric strings.
@@ -263,7 +264,6 @@ Public Class clsTrxDisSegCustomer
                 gf_ExecuteStoredProcedure(True, CommandType.StoredProcedure, sSP, Param1, Param2, Param3, Param4, Param5, Param6, Param7)
             Next
         End With
-        gf_CommitTrans()
     End Sub
 
     Private Function SqlText(ByVal sValue As String) As String

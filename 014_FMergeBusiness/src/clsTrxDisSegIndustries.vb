@@ -200,7 +200,9 @@ Public Class clsTrxDisSegIndustries
 
     Public Overloads Function gf_SaveRecord(ByRef sImportCode As String, ByRef dgvDetails As FMerge_DataGridViewEntry, ByRef sImportRate As String) As Boolean
         Try
+            gf_BeginTrans()
             SaveImportRecord(sImportCode, dgvDetails, sImportRate)
+            gf_CommitTrans()
             gf_SaveRecord = True
         Catch ex As Exception
             gf_RollbackTrans()
@@ -221,10 +223,9 @@ Public Class clsTrxDisSegIndustries
         Dim sForex_ImportCredit As New SqlParameter("@Forex_ImportCredit", SqlDbType.Decimal)
         ' Every industry row for this segment is removed before the grid rows are inserted. Saving
         ' therefore replaces the whole set, and a row left out of the grid is dropped. The delete and
-        ' the inserts share one transaction, which gf_SaveRecord rolls back when any of them fails.
+        ' the inserts share gf_SaveRecord's transaction, which it rolls back when any of them fails.
         Dim sSQLCmd = "DELETE FROM Trx_COA_SegmentDiscontinue_Industries WHERE Fin_SegmentCode ='" & SqlQuote(sImportCode) & "'"
 
-        gf_BeginTrans()
         gf_ExecuteDataset(sSQLCmd)
         sStoredProcedureName = "Finproc_Trx_COA_SegmentDiscontinue_IndustriesInsert"
         ' The segment code is bound once to an Int parameter and shared by every insert in the
@@ -258,7 +259,6 @@ Public Class clsTrxDisSegIndustries
                 Next
             End If
         End With
-        gf_CommitTrans()
     End Sub
 
     Private Shared Function SqlQuote(ByVal sValue As String) As String
