@@ -42,8 +42,8 @@ namespace ChartFX.WinForms
                     seriesAttributes.Clear();
                     seriesAttributes = null;
                 }
-                // Clearing series attributes always drops point attributes too, so the o step
-                // below runs even when the caller did not ask for it.
+                // Clearing series attributes always drops point attributes too, so the PointAttributes
+                // step below runs even when the caller did not ask for it.
                 flags |= ChartDefaults.PointAttributes;
                 if (globalAttributes != null)
                     globalAttributes.MultiMask = Internal.MultiFlag.None;
@@ -65,6 +65,8 @@ namespace ChartFX.WinForms
                 panes.Clear();
                 xAxes.Clear();
             }
+            // Section and custom grid-line disposal share one pass over every axis, so a
+            // single enumeration serves both the AxisSections and CustomGridLines flags.
             if ((flags & (ChartDefaults.AxisSections | ChartDefaults.CustomGridLines)) != 0)
             {
                 foreach (Axis axis in GetAllAxes(true))
@@ -85,8 +87,6 @@ namespace ChartFX.WinForms
             {
                 if (seriesAttributes != null)
                     seriesAttributes.ClearText();
-                // Section and custom grid-line disposal share one pass over every axis, so a
-                // single enumeration serves both the AxisSections and CustomGridLines flags.
                 foreach (Axis axis in GetAllAxes(true))
                     axis.ClearLabelCollections();
             }

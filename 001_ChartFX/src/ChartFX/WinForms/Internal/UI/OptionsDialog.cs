@@ -238,7 +238,7 @@ namespace ChartFX.WinForms.Internal.UI
 			#region OptionsDialog.GroupBox Definition
 
 			GroupBox ctrl= new GroupBox();
-			// b(name) is called before ApplyControlProperties on every factory path. Each factory
+			// SetComponentName(name) is called before ApplyControlProperties on every factory path. Each factory
 			// follows this order.
 			resources.SetComponentName(name);
 			ApplyControlProperties(resources,(Control)ctrl);
