@@ -36,7 +36,7 @@ Public Class M_COA_LevelFour
         cboMainCategory.Enabled = False
         cboSubCategory.Enabled = False
         cboTypeOfAccount.Enabled = False
-        mblnDirty = "0"
+        mblnDirty = Modified.No
 
     End Sub
 

@@ -48,7 +48,7 @@ Public Class M_FinancialSetup
             ' Quarter generation stays off until a record is opened or a new one is started.
             Me.intNoofQuater = 0
         End If
-        mblnDirty = "0"
+        mblnDirty = clsData.Modified.No
         ' Same four columns as dgvPeriod (code, number, start, end), so generated rows can be
         ' added to both.
         TempDGVPeriod.Columns.Add("0", "0")

@@ -17,7 +17,7 @@ Public Class M_GroupProfile_CFProfDiscOps
         pclsGroupProfileCFProfDiscOps.gf_IntializeForm(txtGroupName, dgvDetails)
         ' Reset only after gf_IntializeForm, because filling the grid fires CellValueChanged,
         ' which marks the form as modified.
-        mblnDirty = "0"
+        mblnDirty = Modified.No
         ' While this is True, CellValueChanged still sets mblnDirty but never requests a
         ' description lookup.
         bIsLoadForm = False
@@ -72,7 +72,7 @@ Public Class M_GroupProfile_CFProfDiscOps
     End Sub
 
     Private Sub dgvDetails_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetails.CellValueChanged
-        mblnDirty = "1"
+        mblnDirty = Modified.Yes
         With Me.dgvDetails
             If bIsLoadForm = False Then
                 If .SelectedCells.Item(0).ColumnIndex = 0 Or .SelectedCells.Item(0).ColumnIndex = 1 Then

@@ -42,7 +42,7 @@ Public Class M_Industries
         pclsIndustry.gf_IntializeForm(dgvSummary, txtIndustryCode)
 
         'Sets form as not modified
-        mblnDirty = "0"
+        mblnDirty = clsData.Modified.No
     End Sub
 
     Private Sub M_Industries_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown

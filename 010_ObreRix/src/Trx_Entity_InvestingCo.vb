@@ -25,7 +25,7 @@ Public Class Trx_Entity_InvestingCo
     End Sub
 
     Private Sub Trx_Entity_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        Me.mblnDirty = "0"
+        Me.mblnDirty = clsData.Modified.No
         ' Field lengths come from the "Trx_Investing_Company" definition.
         Call pclsTrxEntity.gf_SetMaxlength(Me, "Trx_Investing_Company", Nothing)
         Call pclsTrxEntity.gf_IntializeForm(dgvSummary, cboEntity, cboInvestingCo, cboInvestingCompanyName)
@@ -106,7 +106,7 @@ Public Class Trx_Entity_InvestingCo
         DeleteDirty = "0"
         sFinEntityMainCode = ""
         cboEntity.Enabled = True
-        Me.mblnDirty = "0"
+        Me.mblnDirty = clsData.Modified.No
         cboEntity.Focus()
     End Sub
 
@@ -120,7 +120,7 @@ Public Class Trx_Entity_InvestingCo
         End If
         ClearForm()
         fMdiForm.ErrorProvider.Clear()
-        Me.mblnDirty = "0"
+        Me.mblnDirty = clsData.Modified.No
         UndisableControl()
         cboEntity.Focus()
     End Sub
@@ -158,7 +158,7 @@ Public Class Trx_Entity_InvestingCo
                                 sEntityHistoryCode = ""
                                 DeleteDirty = "0"
                                 sFinEntityMainCode = ""
-                                Me.mblnDirty = "0"
+                                Me.mblnDirty = clsData.Modified.No
                                 tabInfomation.SelectTab("tabpSummary")
                                 Me.mblnDirty = clsData.Modified.No
                             End If
@@ -176,7 +176,7 @@ Public Class Trx_Entity_InvestingCo
             If .gf_ValidateUserSecurities(True) Then
                 If .gf_Validate(fMdiForm.ErrorProvider, txtTotalShare, txtNoofShare, cboEntity, sEntityHistoryCode, cboInvestingCompanyName, dtpTrxDate, txtEntityAssociateCost, txtExchangeRate, txtTotalInvestmentCost, chkShareAllowZero, chkOCIAllowZero) Then
                     .gf_SaveRecord(sEntityHistoryCode, cboEntity, cboInvestingCo, cboInvestingCompanyName, txtNoofShare, dtpTrxDate, txtTotalShare, txtEntityAssociateCost, txtExchangeRate, txtTotalInvestmentCost, Me.Name, dtpActualTrxDate)
-                    mblnDirty = "0"
+                    mblnDirty = clsData.Modified.No
                     Me.Close()
                 End If
             End If
@@ -197,7 +197,7 @@ Public Class Trx_Entity_InvestingCo
                     sEntityHistoryCode = ""
                     DeleteDirty = "0"
                     sFinEntityMainCode = ""
-                    Me.mblnDirty = "0"
+                    Me.mblnDirty = clsData.Modified.No
                 End If
             End If
         End With
@@ -255,7 +255,7 @@ Public Class Trx_Entity_InvestingCo
         If dlgResult = Windows.Forms.DialogResult.Yes Then
             tlbBsForm_ToolBarbtnSaveNClose_Click()
         ElseIf dlgResult = Windows.Forms.DialogResult.No Then
-            Me.mblnDirty = "0"
+            Me.mblnDirty = clsData.Modified.No
         End If
         ' Reset so later tab changes prompt again.
         ClickTime = 0
@@ -274,7 +274,7 @@ Public Class Trx_Entity_InvestingCo
                 Call RetrieveFormData(sEntityHistoryCode, sFinEntityMainCode)
 
                 Double_click = 0
-                Me.mblnDirty = "0"
+                Me.mblnDirty = clsData.Modified.No
                 ' iCurRow moves only after RetrieveFormData returns, so a load that throws leaves
                 ' the position unchanged.
                 iCurRow = iCurRow - 1
@@ -300,7 +300,7 @@ Public Class Trx_Entity_InvestingCo
                 Call RetrieveFormData(sEntityHistoryCode, sFinEntityMainCode)
 
                 Double_click = 0
-                Me.mblnDirty = "0"
+                Me.mblnDirty = clsData.Modified.No
                 ' iCurRow moves only after RetrieveFormData returns, so a load that throws leaves
                 ' the position unchanged.
                 iCurRow = iCurRow + 1
@@ -318,7 +318,7 @@ Public Class Trx_Entity_InvestingCo
 
 
         ' Any edit marks the form as modified and clears old validation errors.
-        mblnDirty = "1"
+        mblnDirty = clsData.Modified.Yes
         fMdiForm.ErrorProvider.Clear()
 
     End Sub
@@ -337,7 +337,7 @@ Public Class Trx_Entity_InvestingCo
         ' DeleteDirty is set only here, when a record is opened from the summary, and is passed to
         ' the delete prompt.
         DeleteDirty = "1"
-        Me.mblnDirty = "0"
+        Me.mblnDirty = clsData.Modified.No
         Double_click = 0
 
 

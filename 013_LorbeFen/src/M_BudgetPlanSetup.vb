@@ -17,7 +17,7 @@ Public Class M_BudgetPlanSetup
         pclsBudgetPlanSetup.gf_SetMaxlength(Me, "M_BudgetPlanSetup", Nothing)
 
         pclsBudgetPlanSetup.gf_IntializeForm(dgvSummary, txtCode, txtDescription)
-        mblnDirty = "0"
+        mblnDirty = Modified.Unmodified
 
         ' The form is initialised before the view-rights check, and it closes here if that check
         ' fails.

@@ -61,7 +61,7 @@ Public Class M_DataExtractExport_TemptPack_Sgmt
                                                             "15000", "300, 400, 500, 600")
             ' Initialising fills the text boxes and grid, which raises change events that mark the
             ' form dirty. The flag must be reset after that, not before.
-            mblnDirty = Modified.No
+            mblnDirty = clsData.Modified.NoData
             bIsLoadForm = False
             ' View permission is checked after initialising. Without it the form closes itself.
             Dim bAllowView As Boolean = clsData.gf_ValidateAllowViewForm("DataExtractExpSetup", clsData.UserGroupId, False)
