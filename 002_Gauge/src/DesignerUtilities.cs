@@ -242,17 +242,6 @@ internal class DesignerUtilities
 	}
 
 	/// <summary>
-	/// The place of a float's first significant digit.
-	/// </summary>
-	/// <param name="value">The value.</param>
-	/// <returns></returns>
-	public static int FirstDigitPlace(float value)
-	{
-		NumericHelper math = new NumericHelper(value);
-		return math.FirstDigitPlace();
-	}
-
-	/// <summary>
 	/// The place of a double's first significant digit.
 	/// </summary>
 	/// <param name="value">The value.</param>

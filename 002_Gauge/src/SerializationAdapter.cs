@@ -37,7 +37,7 @@ internal sealed class SerializationHelper
 
         // Only the Serializable bit and the Final bit carry over to children; Final is turned into
         // ValueOf.
-		if ( (int)( flagsIn & ObjFlags.Final ) != 0 )
+		if ( ( flagsIn & ObjFlags.Final ) != 0 )
 			flags |= ObjFlags.ValueOf;
 		return flags;
 	}
