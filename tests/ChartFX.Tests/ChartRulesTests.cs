@@ -107,14 +107,14 @@ namespace ChartFX.Tests
             saved.Decimals = 3;
             BinaryPersister writer = new BinaryPersister(stream);
             writer.Start(saved, "CFX", PersFlags.None);
-            ((IPersistable)saved).Serialize(false, writer);
+            ((IPersistable)saved).Serialize(true, writer);
             writer.Dispose();
 
             stream.Position = 0;
             ValueFormat loaded = new ValueFormat();
             BinaryPersistReader reader = new BinaryPersistReader(stream);
             Assert.True(reader.Start(loaded, "CFX", PersFlags.None));
-            ((IPersistable)loaded).Serialize(true, reader);
+            ((IPersistable)loaded).Serialize(false, reader);
             Assert.Equal(AxisFormat.Currency, loaded.Format);
             Assert.Equal(3, loaded.Decimals);
         }
@@ -128,13 +128,13 @@ namespace ChartFX.Tests
             saved.Decimals = 4;
             XmlPersistWriter writer = new XmlPersistWriter(stream, CultureInfo.InvariantCulture, PersFlags.None);
             writer.Start(saved, "CFX", PersFlags.None);
-            ((IPersistable)saved).Serialize(false, writer);
+            ((IPersistable)saved).Serialize(true, writer);
             writer.Dispose();
 
             ValueFormat loaded = new ValueFormat();
             XmlPersistReader reader = new XmlPersistReader(new MemoryStream(stream.ToArray()), loaded, CultureInfo.InvariantCulture);
             reader.Start(loaded, "CFX", PersFlags.None);
-            ((IPersistable)loaded).Serialize(true, reader);
+            ((IPersistable)loaded).Serialize(false, reader);
             Assert.Equal(AxisFormat.Scientific, loaded.Format);
             Assert.Equal(4, loaded.Decimals);
         }
