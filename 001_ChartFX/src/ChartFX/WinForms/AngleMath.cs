@@ -63,12 +63,6 @@ namespace ChartFX.WinForms
 			return ToRad(degrees);
 		}
 
-		/// <summary>Degrees to radians (the label angle in tenths is divided by ten by the caller).</summary>
-		public static double DegToRad(double degrees)
-		{
-			return ToRad(degrees);
-		}
-
 		/// <summary>An angle of whole degrees brought into 0..359.</summary>
 		public static int NormalizeDegrees(int degrees)
 		{
@@ -86,23 +80,12 @@ namespace ChartFX.WinForms
 			return ToDegrees(radians);
 		}
 
-		/// <summary>Radians to degrees.</summary>
-		public static double RadToDeg(double radians)
-		{
-			return ToDegrees(radians);
-		}
-
 		/// <summary>An angle in degrees brought into 0..360.</summary>
 		public static void Normalize(ref double angle)
 		{
 			angle %= 360.0;
 			if (angle < 0)
 				angle += 360.0;
-		}
-
-		public static void NormalizeDegrees(ref double angle)
-		{
-			Normalize(ref angle);
 		}
 
 		public static void AdjustAngle(ref double angle)

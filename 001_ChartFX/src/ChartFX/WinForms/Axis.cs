@@ -187,7 +187,7 @@ namespace ChartFX.WinForms
 			Size siBR;
 			String weird;
 
-			origSize = MeasureValueText(gra, font, ChartUtilities.ToChartValue(dtMin), 0d, labelFormat);
+			origSize = MeasureValueText(gra, font, ChartUtilities.EncodeDate(dtMin), 0d, labelFormat);
 			System.Globalization.CultureInfo english = new System.Globalization.CultureInfo("en-US");
 			weird = labelFormat.FormatDateTime(dtMin, english);
 
@@ -199,7 +199,7 @@ namespace ChartFX.WinForms
 				for (i = 0; i < 6; i++)
 				{
 					dtMin = dtMin.AddDays(1);
-					siBR = MeasureValueText(gra, font, ChartUtilities.ToChartValue(dtMin), 0d, labelFormat);
+					siBR = MeasureValueText(gra, font, ChartUtilities.EncodeDate(dtMin), 0d, labelFormat);
 					if (siBR.Width > origSize.Width)
 						origDate = dtMin;
 					origSize = new Size( Math.Max(siBR.Width, origSize.Width), Math.Max(siBR.Height, origSize.Height) );
@@ -217,7 +217,7 @@ namespace ChartFX.WinForms
 				// origDate is one of 21 to 27 December 1970, so its day never exceeds 27 and a
 				// date with that day exists in every month, February included.
 				dtMin = new DateTime(origDate.Year, i, origDate.Day);
-				siBR = MeasureValueText(gra, font, ChartUtilities.ToChartValue(dtMin), 0d, labelFormat);
+				siBR = MeasureValueText(gra, font, ChartUtilities.EncodeDate(dtMin), 0d, labelFormat);
 				if (siBR.Width > origSize.Width)
 					widestMonth = dtMin;
 				origSize = new Size( Math.Max(siBR.Width, origSize.Width), Math.Max(siBR.Height, origSize.Height) );
@@ -231,7 +231,7 @@ namespace ChartFX.WinForms
 				dtMin = new DateTime(1970, widestMonth.Month, 12);
 				for (i = 0; (i < 7) && (dtMin.DayOfWeek != origDate.DayOfWeek); i++)
 					dtMin = dtMin.AddDays(1);
-				siBR = MeasureValueText(gra, font, ChartUtilities.ToChartValue(dtMin), 0d, labelFormat);
+				siBR = MeasureValueText(gra, font, ChartUtilities.EncodeDate(dtMin), 0d, labelFormat);
 				origSize = new Size( Math.Max(siBR.Width, origSize.Width), Math.Max(siBR.Height, origSize.Height) );
 			}
 			return origSize;

@@ -49,12 +49,6 @@ namespace ChartFX.WinForms
 			}
 		}
 
-		/// <summary>The attributes of a series; -1 gives the global attributes.</summary>
-		internal SeriesAttributes GetSeries(int series)
-		{
-			return GetSeriesAttributes(series);
-		}
-
 		internal SeriesAttributes GetSeriesInfo(int series)
 		{
 			return GetSeriesAttributes(series);
@@ -63,12 +57,6 @@ namespace ChartFX.WinForms
 		internal bool HasSeriesAttributes()
 		{
 			return seriesAttributes != null;
-		}
-
-		/// <summary>The text of a point label or tooltip built from a mask such as "%s %v".</summary>
-		internal string BuildInfoString(string mask, HitType hit, int series, int point, GetInfoStringFlag flags)
-		{
-			return GetInfoString(mask, hit, series, point, flags);
 		}
 
 		/// <summary>Replaces a text of the chart's string table.</summary>
@@ -297,12 +285,6 @@ namespace ChartFX.WinForms
 		#endregion
 
 		#region Resources
-
-		/// <summary>An image of the chart's resources; null when the resources hold none under that name.</summary>
-		internal static object GetImageResource(string name, bool ignoreCase)
-		{
-			return GetImage(name, ignoreCase);
-		}
 
 		internal static object GetImage(string name, bool ignoreCase)
 		{

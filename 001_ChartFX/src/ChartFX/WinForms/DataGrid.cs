@@ -1652,7 +1652,7 @@ namespace ChartFX.WinForms
       {
         // Row edges use proportional division of the content height so rounding is spread out
         // instead of piling up at the bottom.
-        rlineLok.Height = contentRect.Y + ChartUtilities.Prorate(rown + 1, contentRect.Height, verticalState.VisibleCount) - rlineLok.Y;
+        rlineLok.Height = contentRect.Y + ChartUtilities.MulDiv(contentRect.Height, rown + 1, verticalState.VisibleCount) - rlineLok.Y;
         rcline.Y = rlineLok.Y;
 
         // Alternate shading uses the absolute row, including the scroll offset, so the stripes
@@ -1690,7 +1690,7 @@ namespace ChartFX.WinForms
       int n = 0;
       while (n < horizontalState.VisibleCount)
       {
-        rectLok.Width = contentRect.X + ChartUtilities.Prorate(n + 1, contentRect.Width, horizontalState.VisibleCount) - rectLok.X;
+        rectLok.Width = contentRect.X + ChartUtilities.MulDiv(contentRect.Width, n + 1, horizontalState.VisibleCount) - rectLok.X;
         rcol.X = rectLok.X;
 
         if (interlaced == Interlaced.Vertical && (n + horizontalState.ScrollOffset) % 2 == 1)
@@ -1744,7 +1744,7 @@ namespace ChartFX.WinForms
       Rectangle vp = new Rectangle(gridRect.X, contentRect.Y, verticalState.CellSize, rowHeight);
       while (n < last)
       {
-        vp.Height = contentRect.Y + ChartUtilities.Prorate(n - verticalState.ScrollOffset + 1, contentRect.Height, verticalState.VisibleCount) - vp.Y;
+        vp.Height = contentRect.Y + ChartUtilities.MulDiv(contentRect.Height, n - verticalState.ScrollOffset + 1, verticalState.VisibleCount) - vp.Y;
 
         // Only even rows of a doubled pair start a label; the odd row belongs to the same series.
         if (!doubled || (n & 1) == 0)
@@ -1790,7 +1790,7 @@ namespace ChartFX.WinForms
       Rectangle vp = new Rectangle(contentRect.X, gridRect.Y, columnWidth, rowHeight);
       while (n < last)
       {
-        vp.Width = contentRect.X + ChartUtilities.Prorate(n - horizontalState.ScrollOffset + 1, contentRect.Width, horizontalState.VisibleCount) - vp.X;
+        vp.Width = contentRect.X + ChartUtilities.MulDiv(contentRect.Width, n - horizontalState.ScrollOffset + 1, horizontalState.VisibleCount) - vp.X;
 
         if (!doubled || (n & 1) == 0)
         {
@@ -1829,7 +1829,7 @@ namespace ChartFX.WinForms
       int row = verticalState.ScrollOffset;
       while (row < lastRow)
       {
-        vp.Height = contentRect.Y + ChartUtilities.Prorate(row - verticalState.ScrollOffset + 1, height, verticalState.VisibleCount) - vp.Y;
+        vp.Height = contentRect.Y + ChartUtilities.MulDiv(height, row - verticalState.ScrollOffset + 1, verticalState.VisibleCount) - vp.Y;
 
         // Rows above the grid are skipped. The first row past the bottom ends painting.
         if (vp.Bottom >= gridRect.Y)
@@ -1851,7 +1851,7 @@ namespace ChartFX.WinForms
           int column = horizontalState.ScrollOffset;
           while (column < lastColumn)
           {
-            vp.Width = contentRect.X + ChartUtilities.Prorate(column - horizontalState.ScrollOffset + 1, width, horizontalState.VisibleCount) - vp.X;
+            vp.Width = contentRect.X + ChartUtilities.MulDiv(width, column - horizontalState.ScrollOffset + 1, horizontalState.VisibleCount) - vp.X;
 
             if (vp.Right >= gridRect.X)
             {

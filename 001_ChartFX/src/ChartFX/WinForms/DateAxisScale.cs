@@ -189,7 +189,7 @@ namespace ChartFX.WinForms
 					}
 				}
 			}
-			DateTime dateTime = ChartUtilities.ToDate(value);
+			DateTime dateTime = ChartUtilities.FromOADate(value);
 			if (this.monthly)
 			{
 				if (this.quarterly)
@@ -232,9 +232,9 @@ namespace ChartFX.WinForms
 			else
 			{
 				// This rounds up to the next whole multiple of Step.
-				dateTime = ChartUtilities.ToDate(Math.Ceiling(value / this.Step) * this.Step);
+				dateTime = ChartUtilities.FromOADate(Math.Ceiling(value / this.Step) * this.Step);
 			}
-			double first = ChartUtilities.ToChartValue(dateTime);
+			double first = ChartUtilities.EncodeDate(dateTime);
 			return this.NextSample(true, first - value, ref first);
 		}
 
@@ -257,7 +257,7 @@ namespace ChartFX.WinForms
 
 		protected override double AdvanceValue(double value)
 		{
-			DateTime dateTime = ChartUtilities.ToDate(value);
+			DateTime dateTime = ChartUtilities.FromOADate(value);
 			if (this.monthly)
 			{
 				// AddMonths clamps the day, so Jan 31 becomes Feb 28. Without realigning to month
@@ -298,7 +298,7 @@ namespace ChartFX.WinForms
 			{
 				return value + this.Step;
 			}
-			return ChartUtilities.ToChartValue(dateTime);
+			return ChartUtilities.EncodeDate(dateTime);
 		}
 
 		public string FormatLabel(double value, ValueFormat valueFormat)
@@ -307,7 +307,7 @@ namespace ChartFX.WinForms
 			{
 				return valueFormat.FormatNumber(value);
 			}
-			DateTime d = ChartUtilities.ToDate(value);
+			DateTime d = ChartUtilities.FromOADate(value);
 			int year = d.Year;
 			CultureInfo culture = valueFormat.Culture;
 			string format = this.labelFormat;

@@ -1306,7 +1306,7 @@ namespace ChartFX.WinForms
         /// <summary>
         /// Builds four base points. Indices 0 and 1 describe the start end of the axis, and indices
         /// 2 and 3 describe the far end. For a cone, each end is inset toward the axis by an amount
-        /// from ChartUtilities.Prorate, based on offset, length and height.
+        /// from ChartUtilities.MulDiv, based on offset, length and height.
         /// </summary>
         private static Point3D[] GetBaseOutline(ref Point3D from, ref Point3D to, int height, int offset, bool horizontal, bool isCone)
         {
@@ -1321,10 +1321,10 @@ namespace ChartFX.WinForms
                 if (height != 0)
                 {
                     int length = horizontal ? (to.x - from.x) : (to.y - from.y);
-                    startInsetZ = ChartUtilities.Prorate(offset + length, halfDepth, height);
-                    endInsetZ = ChartUtilities.Prorate(offset, halfDepth, height);
-                    startInsetX = ChartUtilities.Prorate(offset + length, halfWidth, height);
-                    endInsetX = ChartUtilities.Prorate(offset, halfWidth, height);
+                    startInsetZ = ChartUtilities.MulDiv(halfDepth, offset + length, height);
+                    endInsetZ = ChartUtilities.MulDiv(halfDepth, offset, height);
+                    startInsetX = ChartUtilities.MulDiv(halfWidth, offset + length, height);
+                    endInsetX = ChartUtilities.MulDiv(halfWidth, offset, height);
                 }
                 else
                 {
@@ -1498,9 +1498,9 @@ namespace ChartFX.WinForms
                 tangentX = (radiusY * radiusY) / distanceY;
                 tangentY *= radiusY / radiusX;
             }
-            // The tangent angle is converted through AngleMath.RadToDeg and then adjusted to the
+            // The tangent angle is converted through AngleMath.ToDegrees and then adjusted to the
             // ellipse's aspect in the same way as the start angle at the call site.
-            double angle = AngleMath.RadToDeg(Math.Atan2(tangentX, tangentY));
+            double angle = AngleMath.ToDegrees(Math.Atan2(tangentX, tangentY));
             angle = AngleMath.EllipseAngle(angle, radiusX, radiusY, horizontal);
             // Past 90° of X rotation the view is upside down, so the widening has to go the other
             // way.
@@ -1667,14 +1667,14 @@ namespace ChartFX.WinForms
             int count;
             double step;
             // With a non-zero height, the base and the top are both inset toward the axis using
-            // ChartUtilities.Prorate with offset and offset + length, as GetBaseOutline does for cones.
+            // ChartUtilities.MulDiv with offset and offset + length, as GetBaseOutline does for cones.
             if (height != 0)
             {
-                int insetX = ChartUtilities.Prorate(offset, halfWidth, height);
-                int insetZ = ChartUtilities.Prorate(offset, halfDepth, height);
+                int insetX = ChartUtilities.MulDiv(halfWidth, offset, height);
+                int insetZ = ChartUtilities.MulDiv(halfDepth, offset, height);
                 count = BuildBase(sides, centerX, to.y, centerZ, halfWidth - insetX, halfDepth - insetZ, basePoints, out step, -1);
-                insetX = ChartUtilities.Prorate(offset + length, halfWidth, height);
-                insetZ = ChartUtilities.Prorate(offset + length, halfDepth, height);
+                insetX = ChartUtilities.MulDiv(halfWidth, offset + length, height);
+                insetZ = ChartUtilities.MulDiv(halfDepth, offset + length, height);
                 if (horizontal)
                 {
                     // The shape ends in a single point when the remaining height equals the
@@ -2156,10 +2156,10 @@ namespace ChartFX.WinForms
             }
             double start = startAngle;
             double end = startAngle + sweepAngle;
-            // The start and end angles are passed through AngleMath.NormalizeDegrees before being compared with
+            // The start and end angles are passed through AngleMath.Normalize before being compared with
             // 180. The original startAngle and sweepAngle are still used for the arcs.
-            AngleMath.NormalizeDegrees(ref start);
-            AngleMath.NormalizeDegrees(ref end);
+            AngleMath.Normalize(ref start);
+            AngleMath.Normalize(ref end);
             LinearGradientBrush gradientBrush = null;
             Brush wallBrush;
             if (this.attributes.Shadow == Shadow.None)

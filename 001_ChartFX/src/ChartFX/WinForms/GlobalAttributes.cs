@@ -641,7 +641,7 @@ namespace ChartFX.WinForms
 				{
 					attributes.SetFlag(AttributesFlags.Horizontal, value);
 					Ambient.ScaleInfo.m_bHorizontal = this.IsHorizontalGallery();
-					this.RequestRepaint( (RepaintFlags)2031679);
+					this.Invalidate( (RepaintFlags)2031679);
 				}
 			}
 		}
@@ -662,7 +662,7 @@ namespace ChartFX.WinForms
 				if ( attributes.stacked != value)
 				{
 					SetAttribute( AttributeCode.Stacked, value);
-					this.RequestRepaint( RepaintFlags.Scale | RepaintFlags.Calculate);
+					this.Invalidate( RepaintFlags.Scale | RepaintFlags.Calculate);
 				}
 			}
 		}
@@ -708,7 +708,7 @@ namespace ChartFX.WinForms
 			{
 				attributes.SetFlag(AttributesFlags.EachBar, value);
 				Ambient.ReloadLegendBox();
-				this.RequestRepaint( (RepaintFlags)4912);
+				this.Invalidate( (RepaintFlags)4912);
 			}
 		}
 
@@ -922,12 +922,6 @@ namespace ChartFX.WinForms
 		internal bool ColorsEachPoint()
 		{
 			return ( this.TypeProp & GalleryProp.OneSeries) != 0 || this.attributes.IsFlag( AttributesFlags.EachBar);
-		}
-
-		/// <summary>Asks the chart to repaint the parts the change touched.</summary>
-		private void RequestRepaint( RepaintFlags flags)
-		{
-			Invalidate( flags);
 		}
 	}
 }

@@ -199,7 +199,7 @@ namespace ChartFX.WinForms
             if(name == null)
                 return null;
             // A null name means the layout chose to show no image, so nothing is loaded.
-            return (Image) Chart.GetImageResource(name + ".png", true);
+            return (Image) Chart.GetImage(name + ".png", true);
         }
 
         AdornmentFlags IAdornment.Draw(AdornmentItem item, IGraphicsEx graphics, ref Rectangle rect, ref AdornmentInfo info, ref PaintInfo paintInfo)

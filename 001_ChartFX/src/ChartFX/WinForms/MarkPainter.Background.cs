@@ -138,7 +138,7 @@ namespace ChartFX.WinForms {
                 if (ud.GetSeriesAttributes(nSeriesToDraw).Visible) {
                     string s = labels[nSeriesToDraw];
                     if (b90) {
-                        p3D.z = dz*nSeriesToDraw + ChartUtilities.Prorate(dz, nSeriesToDraw, nSeries);
+                        p3D.z = dz*nSeriesToDraw + ChartUtilities.MulDiv(nSeriesToDraw, dz, nSeries);
                     } else {
                         // Labels sit at the middle of their series band, for example 33*1 + 16 =
                         // 49 for series 1 when the band is 33.
@@ -190,7 +190,7 @@ namespace ChartFX.WinForms {
             if (uz == null) {
                 // The watermark image is loaded once into the static field; if loading yields null
                 // it is retried on the next call and nothing is drawn.
-                uz = (Image)Chart.GetImageResource("Watermark.png", true);
+                uz = (Image)Chart.GetImage("Watermark.png", true);
             }
 
             Image watermark = uz;
@@ -393,7 +393,7 @@ namespace ChartFX.WinForms {
                     paintInfo.adornmentInfo.ptOffset = ptAdOffset;
                     paintInfo.adornmentInfo.host = ud;
                     paintInfo.paintBar = gm;
-                    ChartUtilities.PaintPlotBackground(ref paintInfo, ref rc, adornmentCurr, colBack);
+                    ChartUtilities.PaintBackground(ref paintInfo, ref rc, adornmentCurr, colBack);
                 } /*if*/
             } /*if*/
 

@@ -48,7 +48,7 @@ namespace ChartFX.WinForms
 					// whose visible position equals the cell number; hidden series take no cell.
 					while(n<seriesCount)
 					{
-						SeriesAttributes sa=ud.GetSeries(n);
+						SeriesAttributes sa=ud.GetSeriesAttributes(n);
 
 						if(sa.Visible)
 						{

@@ -57,7 +57,7 @@ namespace ChartFX.WinForms {
 				}
 				else
 				{
-					radians = AngleMath.DegToRad(angle/10.0);
+					radians = AngleMath.ToRad(angle/10.0);
 					dy=(int)(-System.Math.Cos(radians)*(m_attributesThis.markerSize+1));
 					dx=(int)(-System.Math.Sin(radians)*(m_attributesThis.markerSize+1));
 				}
@@ -72,7 +72,7 @@ namespace ChartFX.WinForms {
 					offset.X+=dx;
 				}
 			}
-			text= m_attributesThis.pointLabels.format!=null?ud.BuildInfoString(m_attributesThis.pointLabels.format,HitType.PointLabels,
+			text= m_attributesThis.pointLabels.format!=null?ud.GetInfoString(m_attributesThis.pointLabels.format,HitType.PointLabels,
 				m_currentSeries,m_currentPoint,ChartFX.WinForms.Internal.GetInfoStringFlag.None):m_axisY.GetActiveFormat().FormatNumber(value/m_axisY.ScaleUnit);
 			// A host handler may change the text or return null; null suppresses drawing.
 			text=GetPointLabelFromEvent(m_axisY,text,m_currentSeries,m_currentPoint);
@@ -187,7 +187,7 @@ namespace ChartFX.WinForms {
 			// crossing with a vertical edge and is skipped.
 			if(count>=2)return;
 			else if(segment.right==segment.left)return;
-			y=segment.top+ChartUtilities.Prorate(segment.bottom-segment.top,x-segment.left,segment.right-segment.left);
+			y=segment.top+ChartUtilities.MulDiv(x-segment.left,segment.bottom-segment.top,segment.right-segment.left);
 			if(y<visible.top||y>visible.bottom)return;
 			points[count++]=new System.Drawing.Point(x,y);
 		}
@@ -197,7 +197,7 @@ namespace ChartFX.WinForms {
 			// meets a horizontal edge at one point.
 			if(count>=2)return;
 			else if(segment.top==segment.bottom)return;
-			x=segment.left+ChartUtilities.Prorate(segment.right-segment.left,y-segment.top,segment.bottom-segment.top);
+			x=segment.left+ChartUtilities.MulDiv(y-segment.top,segment.right-segment.left,segment.bottom-segment.top);
 			if(x<visible.left||x>visible.right)return;
 			points[count++]=new System.Drawing.Point(x,y);
 		}

@@ -504,7 +504,7 @@ namespace ChartFX.WinForms
 			point = m_scaleInfo.m_data.GetPointIndex(point);
 			if (m_chart.ShouldSerializePoint())
 			{
-				selected = m_chart.Points.FindPoint(-1, point);
+				selected = m_chart.Points.FindStored(-1, point);
 			}
 			if (selected == null)
 			{

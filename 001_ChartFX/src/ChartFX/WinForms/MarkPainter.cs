@@ -172,7 +172,7 @@ namespace ChartFX.WinForms
 					// The depth is derived from the control's aspect ratio; the height check
 					// avoids scaling by a zero height.
 					if (this.m_scaleInfo.m_rcControl.Height != 0)
-						this.m_nDepthVal = ChartUtilities.Prorate(100, this.m_scaleInfo.m_rcControl.Width, this.m_scaleInfo.m_rcControl.Height);
+						this.m_nDepthVal = ChartUtilities.MulDiv(this.m_scaleInfo.m_rcControl.Width, 100, this.m_scaleInfo.m_rcControl.Height);
 					this.m_contourView = true;
 				}
 			}
@@ -384,7 +384,7 @@ namespace ChartFX.WinForms
 			}
 
 			if (this.ud.ShouldSerializeTitles())
-				this.ud.Titles.PaintTitles(this, pra);
+				this.ud.Titles.Paint(this, pra);
 
 			if (this.ud.ShouldSerializeExtensions())
 			{

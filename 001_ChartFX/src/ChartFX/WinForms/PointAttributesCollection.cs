@@ -65,11 +65,6 @@ namespace ChartFX.WinForms
 			return attributes;
 		}
 
-		internal PointAttributes FindPoint(int series, int point)
-		{
-			return FindStored(series, point);
-		}
-
 		/// <summary>
 		/// Lays the point's values over attrs: first those for the point in every series, then its
 		/// own, so its own win. True when any value was applied.

@@ -78,10 +78,5 @@ namespace ChartFX.WinForms
 			}
 			return null;
 		}
-
-		internal void PaintTitles(MarkPainter painter, Rectangle[] rects)
-		{
-			Paint(painter, rects);
-		}
 	}
 }

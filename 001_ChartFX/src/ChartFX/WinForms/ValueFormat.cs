@@ -214,7 +214,7 @@ namespace ChartFX.WinForms
 				case AxisFormat.Time:
 				case AxisFormat.DateTime:
 					{
-						return this.FormatDateTime(ChartUtilities.ToDate(d), culture);
+						return this.FormatDateTime(ChartUtilities.FromOADate(d), culture);
 					}
 			}
 
@@ -270,7 +270,7 @@ namespace ChartFX.WinForms
 					{
 						// Dates are parsed with the culture and converted to the chart's numeric
 						// value.
-						return ChartUtilities.ToChartValue(DateTime.Parse(s, culture));
+						return ChartUtilities.EncodeDate(DateTime.Parse(s, culture));
 					}
 			}
 

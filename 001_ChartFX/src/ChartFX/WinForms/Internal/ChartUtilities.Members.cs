@@ -286,13 +286,6 @@ namespace ChartFX.WinForms
 			return edge;
 		}
 
-		/// <summary>half * position / height, rounded: how far a cone or pyramid narrows at position along its height
-		/// (half at the tip), or where a grid line falls among evenly shared rows or columns.</summary>
-		public static int Prorate(int position, int half, int height)
-		{
-			return MulDiv(half, position, height);
-		}
-
 		public static Pen CreatePen(Color color, float width)
 		{
 			return new Pen(color, width);

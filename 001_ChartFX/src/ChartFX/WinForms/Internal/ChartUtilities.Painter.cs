@@ -20,12 +20,6 @@ namespace ChartFX.WinForms
 			return new Pen(color, width);
 		}
 
-		/// <summary>Paints the background of rect, with the adornment when there is one, else with the colour.</summary>
-		public static void PaintPlotBackground(ref PaintInfo paintInfo, ref Rectangle rect, IAdornment background, Color backColor)
-		{
-			PaintBackground(ref paintInfo, ref rect, background, backColor);
-		}
-
 		/// <summary>Fills a plot area (a pane's) with its background adornment when it has one, else with the colour.</summary>
 		public static void PaintPlotBackground(IGraphicsEx gx, ref Rectangle rect, IAdornment background, Color backColor)
 		{

@@ -29,18 +29,6 @@ namespace ChartFX.WinForms
 			return d.ToOADate();
 		}
 
-		/// <summary>A chart value (OLE automation date) as a date.</summary>
-		public static DateTime ToDate(double d)
-		{
-			return DateTime.FromOADate(d);
-		}
-
-		/// <summary>A date as a chart value (OLE automation date).</summary>
-		public static double ToChartValue(DateTime d)
-		{
-			return d.ToOADate();
-		}
-
 		/// <summary>Reads "true"/"false" or a number (non-zero is true); other text leaves the value.</summary>
 		public static bool TryParse(string text, out bool val)
 		{
