@@ -280,12 +280,12 @@ isFailed:
                         ' numCompute only decides whether anything is recorded.
                         dOriAmt = IsDBNumberNull(.Cells("Debit").Value) - IsDBNumberNull(.Cells("Credit").Value)
                     End With
-                    ' Duplicates are matched on account, journal and amount. The amount is
-                    ' compared as the same no-decimal formatted text that gets stored, so two
-                    ' lines that round to the same whole amount count as one.
+                    ' Duplicates are matched on account, journal, grid row and amount, so a
+                    ' journal line recorded already is skipped when its account is totalled
+                    ' again, while another line with the same whole amount is still recorded.
                     Dim dRow() As DataRow = dtblReversalGWAmortised.Select("Fin_COA_Code='" & sFinCOA & "' AND " & _
                                                                             "Fin_DetailCOA_Code = '" & sFinDetailCOA & "' AND " & _
-                                                                            "JournalNo='" & sJournalNo & "' AND " & _
+                                                                            "JournalNo='" & sJournalNo & "' AND RowIndex = " & iDGVRowIndex & " AND " & _
                                                                             "Ori_Amt ='" & FormatNumber(dOriAmt, False) & "'")
                     If dRow.Length = 0 Then
                         Dim newRow As DataRow
@@ -296,6 +296,7 @@ isFailed:
                         newRow("COA_Code") = sCOACode
                         newRow("Description") = sAccDesc
                         newRow("JournalNo") = sJournalNo
+                        newRow("RowIndex") = iDGVRowIndex
 
                         newRow("Fin_DetailCOA_Code") = sFinDetailCOA
                         newRow("Detail_COA_Code") = sDetailCOACode

@@ -112,13 +112,14 @@ Partial Public Class clsTrxReversalJournalScheduleMain
             .Columns.Add("COA_Code", GetType(String))
             .Columns.Add("Description", GetType(String))
             .Columns.Add("JournalNo", GetType(String))
+            .Columns.Add("RowIndex", GetType(Integer))
             .Columns.Add("Fin_DetailCOA_Code", GetType(String))
             .Columns.Add("Detail_COA_Code", GetType(String))
             .Columns.Add("Detail_Description", GetType(String))
             .Columns.Add("Ori_Amt", GetType(String))
             ' RatioAmt appears only in the amortised goodwill, associates deemed and ratio journal
             ' tables, placed before Reversal_Amt. Amounts in every table are kept as strings; only
-            ' Level is numeric.
+            ' Level and the grid row in RowIndex are numeric.
             .Columns.Add("RatioAmt", GetType(String))
             .Columns.Add("Reversal_Amt", GetType(String))
             .Columns.Add("GroupType", GetType(String))

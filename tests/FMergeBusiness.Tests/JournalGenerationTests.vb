@@ -1,8 +1,9 @@
 Imports DrateTix
 
 ''' <summary>
-''' The reversal journal schedule totals its result grid row by row, and the piecemeal disposal of
-''' a minority interest takes every disposal line into its journal.
+''' The reversal journal schedule totals its result grid row by row and reports each journal line
+''' once, and the piecemeal disposal of a minority interest takes every disposal line into its
+''' journal.
 ''' </summary>
 Public Class JournalGenerationTests
 
@@ -18,6 +19,33 @@ Public Class JournalGenerationTests
         Call New clsTrxReversalJournalScheduleMain().gf_TotalDebitCredit(New FMerge_LookUp, dg, NewAccount("77", "2500", "Noncontrolling interest"), txtMI, New FMerge_LookUp, New FMerge_NumberBox, _
                                                                          New FMerge_LookUp, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox, New FMerge_NumberBox)
         Assert.Equal(70.0, CDbl(txtMI.Text))
+    End Sub
+
+    <Theory>
+    <InlineData("gf_generateReversalGWAmortisedReportData", "dtblReversalGWAmortised")>
+    Public Sub ReversalReportKeepsTwoLinesOfOneAccountAndJournalWithEqualAmounts(ByVal sMethod As String, ByVal sTable As String)
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Dim dgTB As FMerge_DataGridViewEntry = NewGrid({"Fin_COA_Code", "Description", "JournalNo", "Debit", "Credit"})
+        For iLine As Integer = 0 To 1
+            dgTB.Rows(dgTB.Rows.Add("1500", "Goodwill", "J1", 100, 0)).Cells("Fin_COA_Code").Tag = "90"
+        Next
+        Dim clsSchedule As New clsTrxReversalJournalScheduleMain
+        clsSchedule.gf_BuildDatatable()
+        Dim tFlags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic
+        Dim mi As Reflection.MethodInfo = GetType(clsTrxReversalJournalScheduleMain).GetMethod(sMethod, tFlags)
+        Dim dtbl As DataTable = CType(GetType(clsTrxReversalJournalScheduleMain).GetField(sTable, tFlags).GetValue(clsSchedule), DataTable)
+
+        For iLine As Integer = 0 To 1
+            Select Case sMethod
+                Case "gf_generateReversalReportData"
+                    mi.Invoke(clsSchedule, New Object() {-100.0, dgTB, iLine, dtbl, ""})
+                Case "gf_generateReversalRatioReportData"
+                    mi.Invoke(clsSchedule, New Object() {100.0, dgTB, iLine, 0.3, ""})
+                Case Else
+                    mi.Invoke(clsSchedule, New Object() {100.0, dgTB, iLine, 0.3})
+            End Select
+        Next
+        Assert.Equal(2, dtbl.Rows.Count)
     End Sub
 
     <Fact>
