@@ -58,11 +58,12 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                     End If
                     sJournalNo = .Rows(iDGVRowIndex).Cells("JournalNo").Value
 
-                    ' The key includes the amount as formatted text with no decimals, so it must
-                    ' be built exactly like the value stored in Reversal_Amt below.
+                    ' The key includes the grid row, so only the same journal line is skipped,
+                    ' and the amount as formatted text with no decimals, so it must be built
+                    ' exactly like the value stored in Reversal_Amt below.
                     Dim dRow() As DataRow = dtblTable.Select("Fin_COA_Code='" & sFinCOA & "' AND " & _
                                                             "Fin_DetailCOA_Code = '" & sFinDetailCOA & "' AND " & _
-                                                            "JournalNo='" & sJournalNo & "' AND " & _
+                                                            "JournalNo='" & sJournalNo & "' AND RowIndex = " & iDGVRowIndex & " AND " & _
                                                             "Reversal_Amt ='" & FormatNumber(numCompute, False) & "'")
 
                     If dRow.Length = 0 Then
@@ -79,6 +80,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain
                             .Item("COA_Code") = sCOACode
                             .Item("Description") = sAccDesc
                             .Item("JournalNo") = sJournalNo
+                            .Item("RowIndex") = iDGVRowIndex
 
                             .Item("Fin_DetailCOA_Code") = sFinDetailCOA
                             .Item("Detail_COA_Code") = sDetailCOACode

@@ -60,10 +60,10 @@ Partial Public Class clsTrxReversalJournalScheduleMain : Inherits clsData
 
                 'Second Condition Where Sell All (remain x 0%) Both Condition Have Same Fin_COA_Code X 0
 
-                Dim drCheck() As DataRow = dtblReversalJrRatio.Select("Fin_COA_Code='" & sFin_COA_Code & "' AND Fin_DetailCOA_Code = '" & sFin_DetailCOA_Code & "' AND " & "JournalNo='" & sJournalNo & "' AND Reversal_Amt ='" & FormatNumber(numCompute * numRatio, False) & "'")
-                ' A row is added only when no existing row matches all four filter values, so
-                ' nothing is added when such a row is already present. Reversal_Amt is
-                ' compared as text in the FormatNumber form.
+                Dim drCheck() As DataRow = dtblReversalJrRatio.Select("Fin_COA_Code='" & sFin_COA_Code & "' AND Fin_DetailCOA_Code = '" & sFin_DetailCOA_Code & "' AND " & "JournalNo='" & sJournalNo & "' AND RowIndex = " & iDGVRowIndex & " AND Reversal_Amt ='" & FormatNumber(numCompute * numRatio, False) & "'")
+                ' A row is added only when no existing row matches all five filter values, so
+                ' the same grid row is not added twice, while another row with the same amount
+                ' is. Reversal_Amt is compared as text in the FormatNumber form.
                 If drCheck.Length = 0 Then
 
                     dblReversalAmt = numCompute * (-1)
@@ -75,6 +75,7 @@ Partial Public Class clsTrxReversalJournalScheduleMain : Inherits clsData
                         .Item("Description") = sDescription
                         'Store JournalNo Info So That Able to Segregate Therefore Calculation Can Be Done
                         .Item("JournalNo") = sJournalNo
+                        .Item("RowIndex") = iDGVRowIndex
                         'Merge Both Coa level 2 and Coa level 4, plus detail,
                         'Putting Fin_Detail_Coa_Code and COA_Code of Fin_Coa_Code Together, So That Only Displays One Account Name.
                         .Item("Fin_DetailCOA_Code") = sFin_DetailCOA_Code

@@ -23,6 +23,8 @@ Public Class JournalGenerationTests
 
     <Theory>
     <InlineData("gf_generateReversalGWAmortisedReportData", "dtblReversalGWAmortised")>
+    <InlineData("gf_generateReversalReportData", "dtblReversalJr")>
+    <InlineData("gf_generateReversalRatioReportData", "dtblReversalJrRatio")>
     Public Sub ReversalReportKeepsTwoLinesOfOneAccountAndJournalWithEqualAmounts(ByVal sMethod As String, ByVal sTable As String)
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
         Dim dgTB As FMerge_DataGridViewEntry = NewGrid({"Fin_COA_Code", "Description", "JournalNo", "Debit", "Credit"})
