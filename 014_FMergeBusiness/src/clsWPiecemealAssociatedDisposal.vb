@@ -182,7 +182,7 @@ Public Class clsWPiecemealAssociatedDisposal
                             ' Lines from the journal grid are added in full and are not scaled by
                             ' numPercentage, unlike the acquisition grid above.
                             numInvest = numInvest + ((.Rows(i).Cells("Forex_Debit").Value) - (.Rows(i).Cells("Forex_Credit").Value))
-                            numdgJournalInvest = (.Rows(i).Cells("Forex_Debit").Value) - (.Rows(i).Cells("Forex_Credit").Value)
+                            numdgJournalInvest = numdgJournalInvest + ((.Rows(i).Cells("Forex_Debit").Value) - (.Rows(i).Cells("Forex_Credit").Value))
                         End If
 
                         'Get revevenu reserve
