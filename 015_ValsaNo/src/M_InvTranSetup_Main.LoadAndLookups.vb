@@ -126,12 +126,21 @@ Partial Public Class M_InvTranSetup_Main
     End Sub
 
 
-    Private Sub cboPeriod_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboPeriod.DataCompleteBinding, cboYear.DataCompleteBinding
+    Private Sub cboPeriod_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboPeriod.DataCompleteBinding
         With cboPeriod.frmLookUpDGV.dgvLookUp
             .Columns("Fin_Period_Code").Visible = False
             .Columns("RowNo").Visible = False
             .Columns("FiscalPeriod").HeaderText = "Financial Period"
             .Columns("FiscalPeriod").Width = 105
+        End With
+    End Sub
+
+    Private Sub cboYear_DataCompleteBinding(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles cboYear.DataCompleteBinding
+        With cboYear.frmLookUpDGV.dgvLookUp
+            .Columns("Fin_Year_Code").Visible = False
+            .Columns("RowNo").Visible = False
+            .Columns("FiscalYear").HeaderText = "Financial Year"
+            .Columns("FiscalYear").Width = 105
         End With
     End Sub
 

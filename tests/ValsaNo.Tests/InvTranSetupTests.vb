@@ -20,4 +20,21 @@ Public Class InvTranSetupTests
         Assert.True(bResult)
     End Sub
 
+    ''' <summary>
+    ''' The year lookup hides its own code column when its rows are bound.
+    ''' </summary>
+    <Fact>
+    Public Sub YearLookupHidesItsCodeColumnWhenBound()
+        Using frm As New ValsaNo.M_InvTranSetup_Main
+            Dim cboYear As DrateTix.FMerge_LookUp = CType(frm.Controls.Find("cboYear", True)(0), DrateTix.FMerge_LookUp)
+            Dim dtYear As New DataTable
+            dtYear.Columns.Add("Fin_Year_Code") : dtYear.Columns.Add("FiscalYear")
+            dtYear.Rows.Add("3", "2024")
+            cboYear.LookupDataBinding = dtYear
+            cboYear.gf_LoadData()
+
+            Assert.False(cboYear.frmLookUpDGV.dgvLookUp.Columns("Fin_Year_Code").Visible)
+        End Using
+    End Sub
+
 End Class
