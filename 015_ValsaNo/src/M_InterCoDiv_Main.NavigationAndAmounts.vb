@@ -150,8 +150,9 @@ Partial Public Class M_InterCoDiv_Main
         If chkAmtOwing.Checked = False Then
             dAmount = IsDBNumberNull(txtTotalPropDiv.Text)
             dPercentage = 1 - IsDBNumberNull(cboPercentageOfShareholding.Text) / 100
-            ' Without a manual override, the amount owing is the share not held: a total of 1,000
-            ' at 80% shareholding gives 1,000 × 0.20 = 200. A checked box keeps the typed amount.
+            ' Without a manual override, the amount owing is the held share: the box holds the
+            ' non-controlling interest, so a total of 1,000 at 20% gives 1,000 × 0.80 = 800. A
+            ' checked box keeps the typed amount.
             dLocalVal = Math.Round(dAmount * dPercentage)
             txtAmtOwing.Text = FormatNumber(dLocalVal)
         End If
@@ -165,8 +166,8 @@ Partial Public Class M_InterCoDiv_Main
 
         If chkOtherPayable.Checked = False Then
             dAmount = IsDBNumberNull(txtTotalPropDiv.Text)
-            ' Without a manual override, the other payable is the held share: 1,000 at 80% gives
-            ' 800. Together with the amount owing it adds back to the total, up to rounding.
+            ' Without a manual override, the other payable is the non-controlling share: 1,000 at
+            ' 20% gives 200. Together with the amount owing it adds back to the total, up to rounding.
             dPercentage = IsDBNumberNull(cboPercentageOfShareholding.Text) / 100
             dLocalVal = Math.Round(dAmount * dPercentage)
             txtOtherPayable.Text = FormatNumber(dLocalVal)
