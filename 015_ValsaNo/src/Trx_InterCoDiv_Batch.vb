@@ -299,13 +299,13 @@ Public Class Trx_InterCoDiv_Batch
                                                                 FormPrev.Dispose()
 
                                                                 ' An empty string means the batch posted without
-                                                                ' error.
+                                                                ' error; any other text stays as the row's status.
                                                                 If strError <> "" Then
                                                                     Call Me.StatusProgress(strRow, strError)
+                                                                Else
+                                                                    Me.BringToFront()
+                                                                    Call Me.StatusProgress(strRow, "", True)
                                                                 End If
-
-                                                                Me.BringToFront()
-                                                                Call Me.StatusProgress(strRow, "", True)
                                                             End If 'End of Wizard
                                                         End If
                                                     End If
