@@ -788,16 +788,18 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                                                 Inst.gf_LoadWizardResult(dgResult, cboAgrGroup, cboGroup, calForm, sIncomeSelected, False, False, False, False, sGroupRemark, "", False, sAgrGroup)
                                                                 Me.BringToFront()
                                                                 ' A non-empty return becomes the status text of
-                                                                ' every row in the group, and that status is then
-                                                                ' overwritten by the completing call below.
+                                                                ' every row in the group, which is then not marked
+                                                                ' completed.
                                                                 sItemList = Inst.gf_LoadWizardResultBatch()
                                                                 Inst.Dispose()
 
-                                                                If sItemList <> "" Then StatusProgress(sIncomeSelected, sItemList)
+                                                                If sItemList <> "" Then
+                                                                    StatusProgress(sIncomeSelected, sItemList)
+                                                                Else
+                                                                    Me.BringToFront()
 
-                                                                Me.BringToFront()
-
-                                                                StatusProgress(sIncomeSelected, "", True)
+                                                                    StatusProgress(sIncomeSelected, "", True)
+                                                                End If
 
                                                             End If
 

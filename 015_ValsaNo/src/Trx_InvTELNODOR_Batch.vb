@@ -823,12 +823,13 @@ Public Class Trx_InvTELNODOR_Batch
                                                                     'Check has calling error recorded from called form. Eg. Sum of tax percentage in F.S. item must equal to 100%
                                                                     message = CallByName(frmCallObject, "gf_LoadWizardResultBatch", CallType.Method)
                                                                     frmCallObject.Dispose()
-                                                                    'Record sccueessful but has error occur
+                                                                    'The journal was not saved: the message stays as the status
                                                                     If Not message = "" Then
                                                                         StatusProgress(sInvTELNODORTrnsID, message)
+                                                                    Else
+                                                                        Me.BringToFront()
+                                                                        StatusProgress(sInvTELNODORTrnsID, "", True) 'Display completed 
                                                                     End If
-                                                                    Me.BringToFront()
-                                                                    StatusProgress(sInvTELNODORTrnsID, "", True) 'Display completed 
                                                                 End If
                                                             End If
                                                         End If

@@ -790,11 +790,11 @@ Public Class Trx_InvtranAsso_Batch
 
                                                                         If strStatus <> "" Then
                                                                             StatusProgress(SelectBatchIndex, strStatus, False)
+                                                                        Else
+                                                                            Me.BringToFront()
+
+                                                                            StatusProgress(SelectBatchIndex, "", True)
                                                                         End If
-
-                                                                        Me.BringToFront()
-
-                                                                        StatusProgress(SelectBatchIndex, "", True)
                                                                     End If
                                                                 End If
                                                             End If
