@@ -300,10 +300,10 @@ Public Class Trx_InterCoDiv_Batch
 
                                                                 ' An empty string means the batch posted without
                                                                 ' error; any other text stays as the row's status.
+                                                                Me.BringToFront()
                                                                 If strError <> "" Then
                                                                     Call Me.StatusProgress(strRow, strError)
                                                                 Else
-                                                                    Me.BringToFront()
                                                                     Call Me.StatusProgress(strRow, "", True)
                                                                 End If
                                                             End If 'End of Wizard

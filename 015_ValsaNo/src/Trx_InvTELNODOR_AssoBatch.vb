@@ -793,11 +793,11 @@ Public Class Trx_InvTELNODOR_AssoBatch
                                                                 sItemList = Inst.gf_LoadWizardResultBatch()
                                                                 Inst.Dispose()
 
+                                                                Me.BringToFront()
+
                                                                 If sItemList <> "" Then
                                                                     StatusProgress(sIncomeSelected, sItemList)
                                                                 Else
-                                                                    Me.BringToFront()
-
                                                                     StatusProgress(sIncomeSelected, "", True)
                                                                 End If
 

@@ -824,10 +824,10 @@ Public Class Trx_InvTELNODOR_Batch
                                                                     message = CallByName(frmCallObject, "gf_LoadWizardResultBatch", CallType.Method)
                                                                     frmCallObject.Dispose()
                                                                     'The journal was not saved: the message stays as the status
+                                                                    Me.BringToFront()
                                                                     If Not message = "" Then
                                                                         StatusProgress(sInvTELNODORTrnsID, message)
                                                                     Else
-                                                                        Me.BringToFront()
                                                                         StatusProgress(sInvTELNODORTrnsID, "", True) 'Display completed 
                                                                     End If
                                                                 End If

@@ -788,11 +788,11 @@ Public Class Trx_InvtranAsso_Batch
                                                                         strStatus = CallByName(myIns, "gf_LoadWizardResultBatch", CallType.Method)
                                                                         myIns.Dispose()
 
+                                                                        Me.BringToFront()
+
                                                                         If strStatus <> "" Then
                                                                             StatusProgress(SelectBatchIndex, strStatus, False)
                                                                         Else
-                                                                            Me.BringToFront()
-
                                                                             StatusProgress(SelectBatchIndex, "", True)
                                                                         End If
                                                                     End If
