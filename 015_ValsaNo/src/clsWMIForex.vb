@@ -171,7 +171,7 @@ Public Class clsWMIForex
                         If .Rows.Count > 0 Then
                             ' If no period is found, strPeriod keeps "0", so the previous-rate
                             ' lookup finds no row and that rate stays 0.
-                            strPeriod = .Rows(0)(0)
+                            If Not IsDBNull(.Rows(0)(0)) Then strPeriod = .Rows(0)(0)
                         End If
                     End With
                 End If
