@@ -333,9 +333,9 @@ Partial Public Class clsWCashFlowWorking
             prmFromOtherOption = New SqlParameter("@fromOtherOption", SqlDbType.Int)
             prmOptionType = New SqlParameter("@OptionType", SqlDbType.Int)
 
-            prmTotalTBForex = New SqlParameter("@Total_TB_Forex", SqlDbType.Decimal)
-            prmCashFlowForex = New SqlParameter("@Total_CashFlow_Forex", SqlDbType.Decimal)
-            prmCashFlowSubTotal = New SqlParameter("@Total_CashFlow_SubGroup_Forex", SqlDbType.Decimal)
+            prmTotalTBForex = New SqlParameter("@Total_TB_Forex", SqlDbType.Decimal) With {.Precision = 22, .Scale = 7}
+            prmCashFlowForex = New SqlParameter("@Total_CashFlow_Forex", SqlDbType.Decimal) With {.Precision = 22, .Scale = 7}
+            prmCashFlowSubTotal = New SqlParameter("@Total_CashFlow_SubGroup_Forex", SqlDbType.Decimal) With {.Precision = 22, .Scale = 7}
 
             ' With a group selected, the in-clause is built from that group's entity hierarchy for
             ' the chosen period. With no group, it is just the single selected entity code.
