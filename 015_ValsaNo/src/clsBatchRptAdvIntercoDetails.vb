@@ -499,7 +499,7 @@ Public Class clsBatchRptAdvIntercoDetails
                 sPeriod = "0" & sPeriod
             End If
 
-            aSuffix(0) = gf_RetrieveEntityShortName(cboEntity.Text("Fin_Entity_Main_Code"))
+            aSuffix(0) = New clsBatchRptIntercoDetails().gf_RetrieveEntityShortName(cboEntity)
             aSuffix(1) = "_"
             aSuffix(2) = CurrentYear
             aSuffix(3) = "_"
