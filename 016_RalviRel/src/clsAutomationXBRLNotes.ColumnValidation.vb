@@ -88,7 +88,7 @@ Partial Public Class clsAutomationXBRLNotes
                             If .Columns(2).Caption.ToString.ToLower <> "XBRL Taxonomy Linkage Description".ToLower Then : gf_ValidateExceptionColExcelColumnName = False : Else : .Columns(2).ColumnName = "Description" : End If
                             If .Columns(3).Caption.ToString.ToLower <> "Name of Group/Entity".ToLower Then : gf_ValidateExceptionColExcelColumnName = False : Else : .Columns(3).ColumnName = "Entity" : End If
                             ' The heading is matched letter for letter as written here.
-                            If .Columns(4).Caption.ToString.ToLower <> "Exception (Category) XBRL Worskheet Code".ToLower Then : gf_ValidateExceptionColExcelColumnName = False : Else : .Columns(4).ColumnName = "XBRLWorksheetCode" : End If
+                            If .Columns(4).Caption.ToString.ToLower <> "Exception (Category) XBRL Worksheet Code".ToLower Then : gf_ValidateExceptionColExcelColumnName = False : Else : .Columns(4).ColumnName = "XBRLWorksheetCode" : End If
                             If .Columns(5).Caption.ToString.ToLower <> "Exception (Category) XBRL Worksheet Description".ToLower Then : gf_ValidateExceptionColExcelColumnName = False : Else : .Columns(5).ColumnName = "XBRLWorksheet" : End If
                             If .Columns(6).Caption.ToString.ToLower <> "Exception (Category) XBRL Category Code".ToLower Then : gf_ValidateExceptionColExcelColumnName = False : Else : .Columns(6).ColumnName = "XBRLCategoryCode" : End If
                             ' Columns after index 7 are ignored.

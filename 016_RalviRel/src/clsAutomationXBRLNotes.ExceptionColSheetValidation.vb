@@ -138,7 +138,7 @@ Partial Public Class clsAutomationXBRLNotes
                             ' E and F share one gate, so a row missing both logs two errors. G and
                             ' H below work the same way.
                             If (clsExtended.IsDBStrNull(lExcelTable.Rows(i)("XBRLWorksheetCode"))).Length = 0 Then
-                                pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "E", CStr(i + 1), sOriWorksheetName, 0, "Exception (Category) XBRL Worskheet Code")
+                                pclsAutomationEntReference.ps_ImportRefEntityExcelValidation(tblErrorLog, "E", CStr(i + 1), sOriWorksheetName, 0, "Exception (Category) XBRL Worksheet Code")
                                 b_TempResult = False
                                 b_RowIsOK = False
                             End If

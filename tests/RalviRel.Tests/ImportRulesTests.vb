@@ -163,4 +163,20 @@ Public Class ImportRulesTests
         Assert.Equal(0, dt.Rows.Count)
     End Sub
 
+    <Fact>
+    Public Sub XbrlExceptionCategorySheetWithItsHeadingsIsAccepted()
+        Dim ds As New DataSet
+        With ds.Tables.Add()
+            For Each sColumn As String In New String() {"ObreRix source", "XBRL Taxonomy Linkage Code", "XBRL Taxonomy Linkage Description", "Name of Group/Entity", _
+                                                        "Exception (Category) XBRL Worksheet Code", "Exception (Category) XBRL Worksheet Description", _
+                                                        "Exception (Category) XBRL Category Code", "Exception (Category) XBRL Category Description"}
+                .Columns.Add(sColumn)
+            Next
+            .Rows.Add("ObreRix", "L1", "Linkage", "Entity One", "W1", "Worksheet", "C1", "Category")
+        End With
+
+        Assert.True(New clsAutomationXBRLNotes().gf_ValidateExceptionColExcelColumnName(ds))
+        Assert.Equal("XBRLWorksheetCode", ds.Tables(0).Columns(4).ColumnName)
+    End Sub
+
 End Class
