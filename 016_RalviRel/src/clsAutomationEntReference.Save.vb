@@ -53,11 +53,6 @@ Partial Public Class clsAutomationEntReference
                 sUpdateId = "Insert"
             Else
                 'Update Mode
-                If gf_DeleteDetailsRecord(sFinCode) = False Then
-                    gf_SaveRecord = False
-                    Exit Try
-                End If
-
                 ' The stored code is compared with the new one so the audit entry can record a
                 ' change of code. The message goes to the audit call through sFinCodeReturn.
                 gv_lctEntityCode = pclsMEntityReference.gf_RetrieveExistingCode(sFinCode)
@@ -179,6 +174,13 @@ Partial Public Class clsAutomationEntReference
                                                                    parCustomerLocation, _
                                                                    parCustomerAssets, _
                                                                    parBusinessSegment, parFinCurrencyCode, parWeightedPLCompute, IIf(sFinCode = "", parFinReturnCode, Nothing)})
+
+            ' The old links are removed only once the audit entry and the update have gone
+            ' through, so a failure in either leaves them in place. An empty key deletes nothing.
+            If gf_DeleteDetailsRecord(sFinCode) = False Then
+                gf_SaveRecord = False
+                Exit Try
+            End If
 
             ' The detail rows are matched on the new code (sCode), not the code stored before the
             ' change. The key is the insert output in add mode, or the existing sFinCode
