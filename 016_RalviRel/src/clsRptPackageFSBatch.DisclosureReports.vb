@@ -273,9 +273,10 @@ Partial Public Class clsRptPackageFSBatch
             End If
             ' The condensed procedures get the entity code as @FinParent and the group code as
             ' @FinEntity, with @bGroupOnly always False. This differs from the other report types,
-            ' which pass one of the two as @FinEntity and leave @FinParent as Nothing.
-            int_FinParent.Value = cboEntity.Text("Fin_Entity_Main_Code")
-            int_FinEntity.Value = cboGroup.Text("Fin_Entity_Main_Code")
+            ' which pass one of the two as @FinEntity and leave @FinParent as Nothing. A blank code
+            ' is likewise left as Nothing.
+            If cboEntity.Text("Fin_Entity_Main_Code") <> "" Then int_FinParent.Value = cboEntity.Text("Fin_Entity_Main_Code")
+            If cboGroup.Text("Fin_Entity_Main_Code") <> "" Then int_FinEntity.Value = cboGroup.Text("Fin_Entity_Main_Code")
             bit_bGroupOnly.Value = False
 
             int_FinToPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")

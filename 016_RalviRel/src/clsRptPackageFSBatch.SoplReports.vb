@@ -182,11 +182,11 @@ Partial Public Class clsRptPackageFSBatch
                 strGroupName = cboGroup.Text
             End If
 
-            ' Unlike the other builders, both codes are always sent: the entity code as @FinParent
-            ' and the group code as @FinEntity, even when the group code is blank. @bGroupOnly is
-            ' always False.
-            prmFinParent.Value = cboEntity.Text("Fin_Entity_Main_Code")
-            prmFinEntity.Value = cboGroup.Text("Fin_Entity_Main_Code")
+            ' Unlike the other builders, the entity code goes as @FinParent and the group code as
+            ' @FinEntity. A blank code is left with no value, as @FinParent is elsewhere, so the
+            ' procedure's default applies. @bGroupOnly is always False.
+            If cboEntity.Text("Fin_Entity_Main_Code") <> "" Then prmFinParent.Value = cboEntity.Text("Fin_Entity_Main_Code")
+            If cboGroup.Text("Fin_Entity_Main_Code") <> "" Then prmFinEntity.Value = cboGroup.Text("Fin_Entity_Main_Code")
             prmGroupOnly.Value = False
             prmFinToPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
             prmLevel.Value = cboLevel.Text("ParameterID")
