@@ -303,6 +303,7 @@ Public Class W_MIForeignExchangeReserve
     End Sub
 
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             ErrorProvider.Clear()
             WizardProgress.IsValidating = True
@@ -327,6 +328,7 @@ Public Class W_MIForeignExchangeReserve
             ' transaction, and the commit comes only after both. This keeps the old journal from
             ' being reversed without a replacement being written.
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
             Dim Postpone As String = ""
             Dim strCurrency As String = ""
 
@@ -335,16 +337,25 @@ Public Class W_MIForeignExchangeReserve
                 ' This call runs before the save. Postpone and strCurrency are passed here and
                 ' later handed to the journal entry screen, so the journal screen gets whatever
                 ' values remain in them after this call.
-                .gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkIsGroup, "W_MIForeignExchangeReserve", Postpone, False, strCurrency)
+                If .gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkIsGroup, "W_MIForeignExchangeReserve", Postpone, False, strCurrency) = False Then
+                    clsConnection.gf_RollbackTrans()
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
             End With
 
             With pclsWPiecemealAcquisitionGoodwill
                 ' numPercentage, intMICOACode, numMIAmt, numMIRate and numMIForexAmt are the same
                 ' fields passed to gf_Generate_Journal on the progress page. The values saved here
-                ' are whatever they hold after that step.
-                .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, Nothing, numPercentage, 0, GoodWillCode, dtpDate, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, 0, 0, 0, 0, 0, 0, CInt(cboGroup.Text("Fin_Entity_Main_Code")), txtAggregateCode2.Text, chkIsGroup.Checked, "", 0)
+                ' are whatever they hold after that step. A failed save has already rolled the
+                ' transaction back.
+                If .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, Nothing, numPercentage, 0, GoodWillCode, dtpDate, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, 0, 0, 0, 0, 0, 0, CInt(cboGroup.Text("Fin_Entity_Main_Code")), txtAggregateCode2.Text, chkIsGroup.Checked, "", 0) = False Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
             End With
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             If dgResult.RowCount > 0 Then
 
@@ -390,6 +401,7 @@ Public Class W_MIForeignExchangeReserve
             End If
 
         Catch ex As Exception
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
             WizardProgress.IsValidating = False
             gclsError.gf_ErrorHandler(ex)
         End Try
