@@ -505,6 +505,7 @@ Partial Public Class W_ComputationMinorityInterest
     ''' and the chosen method in one transaction, writes the audit trail and closes.
     ''' </summary>
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             If clsData.gf_ValidateAllowProcessForm("GrpRestructuring", clsData.UserGroupId) = False Then
                 WizardProgress.IsValidating = False
@@ -516,19 +517,35 @@ Partial Public Class W_ComputationMinorityInterest
             chkBox.Checked = False
 
             clsConnection.gf_BeginTrans()
-            pclsWMIForeignExchangeReserve.gf_ReversePrevious_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkBox, Me.Name, False)
+            blnInTrans = True
+            If pclsWMIForeignExchangeReserve.gf_ReversePrevious_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkBox, Me.Name, False) = False Then
+                clsConnection.gf_RollbackTrans()
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+            ' A failed save has already rolled the transaction back.
             With pclsWPiecemealAcquisitionGoodwill
-                .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, _
+                If .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, _
                                  GoodWillCode, dtpDate, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, _
                                  0, 0, 0, 0, 0, 0, _
-                                 cboGroup.Text("Fin_Entity_Main_Code"), txtAggregateCode2.Text, False, "", 0)
-                .gf_SaveGoodwill(dgAcquisitionII, "NewAcq", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, GoodWillCode, dtpDate)
+                                 cboGroup.Text("Fin_Entity_Main_Code"), txtAggregateCode2.Text, False, "", 0) = False Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
+                If .gf_SaveGoodwill(dgAcquisitionII, "NewAcq", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, GoodWillCode, dtpDate) = False Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
                 ' Under fair value the goodwill and the extra minority interest are kept with the method.
-                .gf_SaveGoodwill(CStr(GoodWillCode), 0, rbtnShareNA.Checked, rbtnMeasuredFairvalue.Checked, _
+                If .gf_SaveGoodwill(CStr(GoodWillCode), 0, rbtnShareNA.Checked, rbtnMeasuredFairvalue.Checked, _
                                  CStr(IIf(rbtnMeasuredFairvalue.Checked, clsExtended.IsDBNumberNull(cboGoodwill.Text("Fin_COA_Code")), 0)), numGoodwill, _
-                                 CStr(intExtraMICOACode), numExtraMIForexAmt)
+                                 CStr(intExtraMICOACode), numExtraMIForexAmt) = False Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
             End With
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             Dim pdatPeriodOfFrom As String = ""
             Dim pdatPeriodOfTo As String = ""
@@ -539,6 +556,7 @@ Partial Public Class W_ComputationMinorityInterest
             End If
             Me.Close()
         Catch ex As Exception
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
         End Try
     End Sub
 

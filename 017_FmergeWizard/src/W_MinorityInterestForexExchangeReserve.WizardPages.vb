@@ -500,6 +500,7 @@ Partial Public Class W_MinorityInterestForexExchangeReserve
     ''' and hands the result to journal entry.
     ''' </summary>
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             ErrorProvider.Clear()
             WizardProgress.IsValidating = True
@@ -523,9 +524,19 @@ Partial Public Class W_MinorityInterestForexExchangeReserve
             Dim strCurrency As String = ""
 
             clsConnection.gf_BeginTrans()
-            pclsWMIForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkIsGroup, Me.Name, Postpone, False, strCurrency)
-            pclsWPiecemealAcquisitionGoodwill.gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, Nothing, numPercentage, 0, GoodWillCode, dtpDate, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, 0, 0, 0, 0, 0, 0, CInt(cboGroup.Text("Fin_Entity_Main_Code")), txtAggregateCode2.Text, chkIsGroup.Checked, "", 0)
+            blnInTrans = True
+            If pclsWMIForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkIsGroup, Me.Name, Postpone, False, strCurrency) = False Then
+                clsConnection.gf_RollbackTrans()
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+            ' A failed save has already rolled the transaction back.
+            If pclsWPiecemealAcquisitionGoodwill.gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, Nothing, numPercentage, 0, GoodWillCode, dtpDate, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, 0, 0, 0, 0, 0, 0, CInt(cboGroup.Text("Fin_Entity_Main_Code")), txtAggregateCode2.Text, chkIsGroup.Checked, "", 0) = False Then
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             If dgResult.RowCount > 0 Then
                 Dim FiscalYear As String = ""
@@ -549,6 +560,7 @@ Partial Public Class W_MinorityInterestForexExchangeReserve
                 End If
             End If
         Catch ex As Exception
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
         End Try
     End Sub
 
