@@ -258,12 +258,15 @@ Partial Public Class W_MinorityInterestForexExchangeReserve
 
     Private Sub WizardInvestment_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardInvestment.ShowFromNext
         Try
-            ' The grid loads only the first time the page is shown. Coming back to the page keeps
-            ' the user's ticks and edits.
-            If (dgInvestment.RowCount > 0) Then Exit Sub
+            ' The grid loads again only when the entity or investing company has changed since it
+            ' was loaded. Coming back to the page otherwise keeps the user's ticks and edits.
+            If (dgInvestment.RowCount > 0) AndAlso dgInvestment.Tag = cboEntity.Text("Fin_Entity_Main_Code") & "/" & cboGroup.Text("Fin_Entity_Main_Code") Then Exit Sub
             ' Any load error is swallowed and leaves the grid empty. The share count then stays 0,
             ' and the check on Next blocks moving on.
             pclsTrxEntity.gf_IntializeForm(dgInvestment, cboEntity, cboGroup, "", False, False)
+            dgInvestment.Tag = cboEntity.Text("Fin_Entity_Main_Code") & "/" & cboGroup.Text("Fin_Entity_Main_Code")
+            ' The totals are counted again over the new rows, none of them ticked yet.
+            dgInvestment_CellValidated(dgInvestment, New DataGridViewCellEventArgs(10, 0))
         Catch
         End Try
     End Sub
@@ -287,9 +290,11 @@ Partial Public Class W_MinorityInterestForexExchangeReserve
 #Region "3. Share Issue"
     Private Sub WizardShareIssue_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardShareIssue.ShowFromNext
         Try
-            If (dgShareholding.RowCount > 0) Then Exit Sub
+            If (dgShareholding.RowCount > 0) AndAlso dgShareholding.Tag = cboEntity.Text("Fin_Entity_Main_Code") Then Exit Sub
             ' This grid is loaded by entity alone; the group is not passed.
             pclsTrxEntityTotalShareIssued.gf_IntializeForm(dgShareholding, cboEntity)
+            dgShareholding.Tag = cboEntity.Text("Fin_Entity_Main_Code")
+            dgShareholding_CellValidated(dgShareholding, New DataGridViewCellEventArgs(5, 0))
         Catch
         End Try
     End Sub
@@ -318,10 +323,11 @@ Partial Public Class W_MinorityInterestForexExchangeReserve
 
     Private Sub WizardAcquisitionI_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardAcquisitionI.ShowFromNext
         Try
-            ' Like the other pages, this grid is filled only once, so entries already on it
-            ' survive Back and Next.
-            If (dgAcquisitionI.RowCount > 0) Then Exit Sub
+            ' Like the other pages, this grid is filled again only for another entity, so entries
+            ' already on it survive Back and Next.
+            If (dgAcquisitionI.RowCount > 0) AndAlso dgAcquisitionI.Tag = cboEntity.Text("Fin_Entity_Main_Code") Then Exit Sub
             pclsWProcessOBTB.gf_RetrieveAvailablePreAcq(dgAcquisitionI, cboEntity, "AddAcq")
+            dgAcquisitionI.Tag = cboEntity.Text("Fin_Entity_Main_Code")
         Catch
         End Try
     End Sub
