@@ -274,12 +274,14 @@ Partial Public Class W_ComputationMinorityInterest
 
     Private Sub WizardShareIssue_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardShareIssue.ShowFromNext
         Try
-            ' The shareholding grid is loaded only once, so returning to this page keeps the
-            ' user's ticks.
-            If dgShareholding.RowCount > 0 Then
+            ' The shareholding grid is loaded again only for another entity, so returning to this
+            ' page keeps the user's ticks.
+            If dgShareholding.RowCount > 0 AndAlso dgShareholding.Tag = cboEntity.Text("Fin_Entity_Main_Code") Then
                 Exit Sub
             End If
             pclsTrxEntityTotalShareIssued.gf_IntializeForm(dgShareholding, cboEntity)
+            dgShareholding.Tag = cboEntity.Text("Fin_Entity_Main_Code")
+            dgShareholding_CellValidated(dgShareholding, New DataGridViewCellEventArgs(5, 0))
         Catch ex As Exception
         End Try
     End Sub
@@ -312,9 +314,12 @@ Partial Public Class W_ComputationMinorityInterest
 
     Private Sub WizardInvestment_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardInvestment.ShowFromNext
         Try
-            ' Loaded only once, so going Back and Next again keeps the user's ticks.
-            If dgInvestment.RowCount > 0 Then Exit Sub
+            ' Loaded again only for another entity or investing company, so going Back and Next
+            ' again keeps the user's ticks. The totals are then counted over the new rows.
+            If dgInvestment.RowCount > 0 AndAlso dgInvestment.Tag = cboEntity.Text("Fin_Entity_Main_Code") & "/" & cboGroup.Text("Fin_Entity_Main_Code") Then Exit Sub
             pclsTrxEntity.gf_IntializeForm(dgInvestment, cboEntity, cboGroup, "", False, False)
+            dgInvestment.Tag = cboEntity.Text("Fin_Entity_Main_Code") & "/" & cboGroup.Text("Fin_Entity_Main_Code")
+            dgInvestment_CellValidated(dgInvestment, New DataGridViewCellEventArgs(10, 0))
         Catch ex As Exception
         End Try
     End Sub
@@ -341,8 +346,9 @@ Partial Public Class W_ComputationMinorityInterest
 
     Private Sub WizardAcquisitionI_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardAcquisitionI.ShowFromNext
         Try
-            If dgAcquisitionI.RowCount > 0 Then Exit Sub
+            If dgAcquisitionI.RowCount > 0 AndAlso dgAcquisitionI.Tag = cboEntity.Text("Fin_Entity_Main_Code") Then Exit Sub
             pclsWProcessOBTB.gf_RetrieveAvailablePreAcq(dgAcquisitionI, cboEntity, "New")
+            dgAcquisitionI.Tag = cboEntity.Text("Fin_Entity_Main_Code")
         Catch ex As Exception
         End Try
     End Sub
