@@ -15,6 +15,7 @@ Partial Public Class W_SegmentDiscontinue
         Dim lstrJournalNo As String
         Dim ldtbPeriod As DataTable
         Dim ldtsPeriod As DataSet
+        Dim blnInTrans As Boolean = False
         Try
             ProgressBarImport.Value = ProgressBarImport.Value + 1
             dtblSegment = New DataTable
@@ -35,6 +36,7 @@ Partial Public Class W_SegmentDiscontinue
             ' The transaction starts only after the pre-check has passed, so that early exit has
             ' nothing to roll back. Every later exit rolls back before leaving.
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
             If chkMultiple.Checked = True Then
                 ldtsPeriod = pclsWSegmentDiscontinue.gf_RetrievePeriodCount(cboPeriod)
 
@@ -182,6 +184,7 @@ Partial Public Class W_SegmentDiscontinue
             End With
             ' The commit is reached only when every step above has succeeded.
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
             ProgressBarCOA.Value = ProgressBarCOA.Value + 1
             ' Multi-period runs continue to the progress page with IsCancel set. Single-period
             ' runs go straight to the import review page.
@@ -194,6 +197,9 @@ Partial Public Class W_SegmentDiscontinue
             ProgressBarImport.Value = 0
             ProgressBarImport.Visible = False
         Catch ex As Exception
+            ' An error inside the transaction, such as a period list that could not be read for
+            ' the balance check, undoes the run before it is reported.
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
             Throw
         End Try
     End Sub
