@@ -878,9 +878,9 @@ Public Class clsProfitLoss
 
             ' The condensed reports swap the usual roles: the entity code goes to @FinParent and
             ' the group code to @FinEntity. @bGroupOnly is always False here, whichever picker was
-            ' filled.
-            paramProcessCode.Value = cboEntity.Text("Fin_Entity_Main_Code")
-            paramEntity.Value = cboGroup.Text("Fin_Entity_Main_Code")
+            ' filled. A blank code is left as Nothing, so the procedure's default applies.
+            If cboEntity.Text("Fin_Entity_Main_Code") <> "" Then paramProcessCode.Value = cboEntity.Text("Fin_Entity_Main_Code")
+            If cboGroup.Text("Fin_Entity_Main_Code") <> "" Then paramEntity.Value = cboGroup.Text("Fin_Entity_Main_Code")
             paramShowGroup.Value = False
             paramToPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
             paramLevel.Value = cboLevel.Text("ParameterID")
@@ -1650,9 +1650,9 @@ Public Class clsProfitLoss
             End If
 
             ' The same swap as in gf_ProcessReportCondensed applies: the entity goes to @FinParent
-            ' and the group goes to @FinEntity.
-            paramProcessCode.Value = cboEntity.Text("Fin_Entity_Main_Code")
-            paramEntity.Value = cboGroup.Text("Fin_Entity_Main_Code")
+            ' and the group goes to @FinEntity, and a blank code is left as Nothing.
+            If cboEntity.Text("Fin_Entity_Main_Code") <> "" Then paramProcessCode.Value = cboEntity.Text("Fin_Entity_Main_Code")
+            If cboGroup.Text("Fin_Entity_Main_Code") <> "" Then paramEntity.Value = cboGroup.Text("Fin_Entity_Main_Code")
             paramShowGroup.Value = False
             paramToPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
             paramLevel.Value = cboLevel.Text("ParameterID")

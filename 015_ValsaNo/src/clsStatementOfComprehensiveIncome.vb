@@ -364,10 +364,11 @@ Public Class clsStatementOfComprehensiveIncome
                 BranchName = cboGroup.Text
                 paramGroupOnly.Value = False
             End If
-            ' Both codes are always sent: the entity as @FinParent and the group as @FinEntity.
-            ' The other report methods send only one of them.
-            paramFinParent.Value = cboEntity.Text("Fin_Entity_Main_Code")
-            paramFinGroupEntity.Value = cboGroup.Text("Fin_Entity_Main_Code")
+            ' Both codes are sent: the entity as @FinParent and the group as @FinEntity, a blank
+            ' code as Nothing so the procedure's default applies. The other report methods send
+            ' only one of them.
+            If cboEntity.Text("Fin_Entity_Main_Code") <> "" Then paramFinParent.Value = cboEntity.Text("Fin_Entity_Main_Code")
+            If cboGroup.Text("Fin_Entity_Main_Code") <> "" Then paramFinGroupEntity.Value = cboGroup.Text("Fin_Entity_Main_Code")
             paramFinToPeriod.Value = cboFromPeriod.Text("Fin_Period_Code")
             paramLevel.Value = cboLevel.Text("ParameterID")
             paramRemoveZero.Value = chkRemoveZero.Checked
