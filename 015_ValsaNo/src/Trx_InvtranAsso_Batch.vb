@@ -788,13 +788,13 @@ Public Class Trx_InvtranAsso_Batch
                                                                         strStatus = CallByName(myIns, "gf_LoadWizardResultBatch", CallType.Method)
                                                                         myIns.Dispose()
 
-                                                                        If strStatus <> "" Then
-                                                                            StatusProgress(SelectBatchIndex, strStatus, False)
-                                                                        End If
-
                                                                         Me.BringToFront()
 
-                                                                        StatusProgress(SelectBatchIndex, "", True)
+                                                                        If strStatus <> "" Then
+                                                                            StatusProgress(SelectBatchIndex, strStatus, False)
+                                                                        Else
+                                                                            StatusProgress(SelectBatchIndex, "", True)
+                                                                        End If
                                                                     End If
                                                                 End If
                                                             End If

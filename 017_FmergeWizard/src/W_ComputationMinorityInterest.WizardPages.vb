@@ -274,12 +274,14 @@ Partial Public Class W_ComputationMinorityInterest
 
     Private Sub WizardShareIssue_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardShareIssue.ShowFromNext
         Try
-            ' The shareholding grid is loaded only once, so returning to this page keeps the
-            ' user's ticks.
-            If dgShareholding.RowCount > 0 Then
+            ' The shareholding grid is loaded again only for another entity, so returning to this
+            ' page keeps the user's ticks.
+            If dgShareholding.RowCount > 0 AndAlso dgShareholding.Tag = cboEntity.Text("Fin_Entity_Main_Code") Then
                 Exit Sub
             End If
             pclsTrxEntityTotalShareIssued.gf_IntializeForm(dgShareholding, cboEntity)
+            dgShareholding.Tag = cboEntity.Text("Fin_Entity_Main_Code")
+            dgShareholding_CellValidated(dgShareholding, New DataGridViewCellEventArgs(5, 0))
         Catch ex As Exception
         End Try
     End Sub
@@ -312,9 +314,12 @@ Partial Public Class W_ComputationMinorityInterest
 
     Private Sub WizardInvestment_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardInvestment.ShowFromNext
         Try
-            ' Loaded only once, so going Back and Next again keeps the user's ticks.
-            If dgInvestment.RowCount > 0 Then Exit Sub
+            ' Loaded again only for another entity or investing company, so going Back and Next
+            ' again keeps the user's ticks. The totals are then counted over the new rows.
+            If dgInvestment.RowCount > 0 AndAlso dgInvestment.Tag = cboEntity.Text("Fin_Entity_Main_Code") & "/" & cboGroup.Text("Fin_Entity_Main_Code") Then Exit Sub
             pclsTrxEntity.gf_IntializeForm(dgInvestment, cboEntity, cboGroup, "", False, False)
+            dgInvestment.Tag = cboEntity.Text("Fin_Entity_Main_Code") & "/" & cboGroup.Text("Fin_Entity_Main_Code")
+            dgInvestment_CellValidated(dgInvestment, New DataGridViewCellEventArgs(10, 0))
         Catch ex As Exception
         End Try
     End Sub
@@ -341,8 +346,9 @@ Partial Public Class W_ComputationMinorityInterest
 
     Private Sub WizardAcquisitionI_ShowFromNext(ByVal sender As Object, ByVal e As System.EventArgs) Handles WizardAcquisitionI.ShowFromNext
         Try
-            If dgAcquisitionI.RowCount > 0 Then Exit Sub
+            If dgAcquisitionI.RowCount > 0 AndAlso dgAcquisitionI.Tag = cboEntity.Text("Fin_Entity_Main_Code") Then Exit Sub
             pclsWProcessOBTB.gf_RetrieveAvailablePreAcq(dgAcquisitionI, cboEntity, "New")
+            dgAcquisitionI.Tag = cboEntity.Text("Fin_Entity_Main_Code")
         Catch ex As Exception
         End Try
     End Sub
@@ -505,6 +511,7 @@ Partial Public Class W_ComputationMinorityInterest
     ''' and the chosen method in one transaction, writes the audit trail and closes.
     ''' </summary>
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             If clsData.gf_ValidateAllowProcessForm("GrpRestructuring", clsData.UserGroupId) = False Then
                 WizardProgress.IsValidating = False
@@ -516,19 +523,35 @@ Partial Public Class W_ComputationMinorityInterest
             chkBox.Checked = False
 
             clsConnection.gf_BeginTrans()
-            pclsWMIForeignExchangeReserve.gf_ReversePrevious_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkBox, Me.Name, False)
+            blnInTrans = True
+            If pclsWMIForeignExchangeReserve.gf_ReversePrevious_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkBox, Me.Name, False) = False Then
+                clsConnection.gf_RollbackTrans()
+                WizardProgress.IsValidating = False
+                Exit Sub
+            End If
+            ' A failed save has already rolled the transaction back.
             With pclsWPiecemealAcquisitionGoodwill
-                .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, _
+                If .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, _
                                  GoodWillCode, dtpDate, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, _
                                  0, 0, 0, 0, 0, 0, _
-                                 cboGroup.Text("Fin_Entity_Main_Code"), txtAggregateCode2.Text, False, "", 0)
-                .gf_SaveGoodwill(dgAcquisitionII, "NewAcq", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, GoodWillCode, dtpDate)
+                                 cboGroup.Text("Fin_Entity_Main_Code"), txtAggregateCode2.Text, False, "", 0) = False Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
+                If .gf_SaveGoodwill(dgAcquisitionII, "NewAcq", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, GoodWillCode, dtpDate) = False Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
                 ' Under fair value the goodwill and the extra minority interest are kept with the method.
-                .gf_SaveGoodwill(CStr(GoodWillCode), 0, rbtnShareNA.Checked, rbtnMeasuredFairvalue.Checked, _
+                If .gf_SaveGoodwill(CStr(GoodWillCode), 0, rbtnShareNA.Checked, rbtnMeasuredFairvalue.Checked, _
                                  CStr(IIf(rbtnMeasuredFairvalue.Checked, clsExtended.IsDBNumberNull(cboGoodwill.Text("Fin_COA_Code")), 0)), numGoodwill, _
-                                 CStr(intExtraMICOACode), numExtraMIForexAmt)
+                                 CStr(intExtraMICOACode), numExtraMIForexAmt) = False Then
+                    WizardProgress.IsValidating = False
+                    Exit Sub
+                End If
             End With
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             Dim pdatPeriodOfFrom As String = ""
             Dim pdatPeriodOfTo As String = ""
@@ -539,6 +562,7 @@ Partial Public Class W_ComputationMinorityInterest
             End If
             Me.Close()
         Catch ex As Exception
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
         End Try
     End Sub
 
