@@ -690,6 +690,7 @@ ByRef lblFromPeriod As Label) As Boolean
             End If
 
         Catch ex As Exception
+            gf_Validate = False
         End Try
     End Function
 

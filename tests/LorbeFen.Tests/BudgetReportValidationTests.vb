@@ -17,4 +17,17 @@ Public Class BudgetReportValidationTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' With every field filled but an empty report format list, no format is chosen and the report
+    ''' is not run.
+    ''' </summary>
+    <Fact>
+    Public Sub BudgetBS_EmptyReportFormatList_IsNotValid()
+        Dim cls As New LorbeFen.clsBudget_BS
+
+        Assert.False(cls.gf_Validate(New ErrorProvider, New DrateTix.FMerge_LookUp With {.Text = "P1"}, New DrateTix.FMerge_LookUp With {.Text = "G1"},
+                                     New DrateTix.FMerge_LookUp With {.Text = "E1"}, New DrateTix.FMerge_LookUp With {.Text = "1"},
+                                     New DrateTix.FMerge_LookUp With {.Text = "PLAN1"}, New DrateTix.FMerge_DataGridViewEntry))
+    End Sub
+
 End Class
