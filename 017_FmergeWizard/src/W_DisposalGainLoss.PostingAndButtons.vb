@@ -10,6 +10,7 @@ Partial Public Class W_DisposalGainLoss
     ''' with the results.
     ''' </summary>
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             ' Setting IsValidating to False keeps the wizard open when the group is not allowed to
             ' process.
@@ -43,6 +44,7 @@ Partial Public Class W_DisposalGainLoss
             pclsWOCIMinorityShareofProfit.gs_ReversePreviousOCIJournal(chx, cboEntity, cboGroup, cboPeriod, txtOCIEntry.Text, strOCIError, strOCIJournal, dgOCIResult, dgResult, blnEliminateDividend)
 
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
 
             If Me.Name = "W_DisposalGainLoss_SubsiToAss" Then
                 ' Only the subsidiary-to-associate variant passes a sold ratio. For example, 30
@@ -92,6 +94,7 @@ Partial Public Class W_DisposalGainLoss
             Call pclsWPiecemealAcquisitionGoodwill.gf_SaveGoodwillGainLossREWorking(GoodWillCode, numREWorkPostAcq, numREWorkPsotAcqRemainShares, numREWorkCurYrProfit, numREWorkPostAcqPriorSubsi, numREWorkPostAcqPriorSubsiRemainShares, numREWorkRErecyclingOCIitems, numREWorkWorkingtotal)
 
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             Dim clsnumUserDefinedScheduleResultCount As DrateTix.FMerge_NumberBox = New DrateTix.FMerge_NumberBox
             ' The schedule result count is passed to the OCI screen as a one-off number box
@@ -164,6 +167,9 @@ Partial Public Class W_DisposalGainLoss
                 End If
             End If
         Catch ex As Exception
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
+            WizardProgress.IsValidating = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
