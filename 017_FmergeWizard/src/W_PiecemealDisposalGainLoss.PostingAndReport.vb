@@ -10,6 +10,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
     ''' hands the results to journal entry.
     ''' </summary>
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             'Secuity validation
             If FMergeBusiness.clsData.gf_ValidateAllowProcessForm("GrpRestructuring", FMergeBusiness.clsData.UserGroupId) = False Then
@@ -22,6 +23,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
             ' The reversal and all four goodwill saves run inside this one transaction, which is
             ' committed only after the last save.
             FMergeBusiness.clsConnection.gf_BeginTrans()
+            blnInTrans = True
 
             'delete previous data when user refresh
             Dim ErrorMesg As String = ""
@@ -174,6 +176,7 @@ Partial Public Class W_PiecemealDisposalGainLoss
             ' It is reached only if the reversal and all four saves completed without an
             ' exception.
             FMergeBusiness.clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             ' With an empty result grid the data is still committed, but no audit entry is written
             ' and the wizard stays open.
@@ -254,6 +257,9 @@ Partial Public Class W_PiecemealDisposalGainLoss
                 End If
             End If
         Catch ex As Exception
+            If blnInTrans Then FMergeBusiness.clsConnection.gf_RollbackTrans()
+            Me.WizardProgress.IsValidating = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
