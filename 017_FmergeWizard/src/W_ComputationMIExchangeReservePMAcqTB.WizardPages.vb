@@ -504,6 +504,7 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
     ' Description:  Close from Next button: reverse the earlier journal, save the result and hand it to the journal entry screen
     '-----------------------------------------------------------------------------------------------------------------------------------------
     Private Sub WizardProgress_CloseFromNext(ByVal sender As System.Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             ErrorProvider.Clear()
             WizardProgress.IsValidating = True
@@ -528,9 +529,11 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
             Dim strCurrency As String = ""
 
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
             pclsWMIForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkIsGroup, Me.Name, Postpone, False, strCurrency)
             pclsWPiecemealAcquisitionGoodwill.gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, Nothing, numPercentage, 0, GoodWillCode, dtpDate, intMICOACode, numMIAmt, numMIRate, numMIForexAmt, 0, 0, 0, 0, 0, 0, CInt(cboGroup.Text("Fin_Entity_Main_Code")), txtAggregateCode2.Text, chkIsGroup.Checked, "", 0)
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             If dgResult.RowCount > 0 Then
                 Dim FiscalYear As String = ""
@@ -554,6 +557,9 @@ Partial Public Class W_ComputationMIExchangeReservePMAcqTB
                 End If
             End If
         Catch ex As Exception
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
+            WizardProgress.IsValidating = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -522,6 +522,7 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
     ''' and the chosen goodwill option in one transaction, writes the audit trail and closes.
     ''' </summary>
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             If gf_ValidateAllowProcessForm("GrpRestructuring", UserGroupId) = False Then
                 WizardProgress.IsValidating = False
@@ -533,6 +534,7 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
             chkBox.Checked = False
 
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
             pclsWMIForeignExchangeReserve.gf_ReversePrevious_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkBox, Me.Name, False)
             With pclsWPiecemealAcquisitionGoodwill
                 .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, _
@@ -545,6 +547,7 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
                                  CStr(IsDBNumberNull(cboMI.Text("Fin_COA_Code"))), numAmountTransferEquity, numOriMIAmt, chkEnable.Checked)
             End With
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             Dim pdatPeriodOfFrom As String = ""
             Dim pdatPeriodOfTo As String = ""
@@ -555,6 +558,9 @@ Partial Public Class W_PiecemealAcquisitionGoodwill
             End If
             Me.Close()
         Catch ex As Exception
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
+            WizardProgress.IsValidating = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

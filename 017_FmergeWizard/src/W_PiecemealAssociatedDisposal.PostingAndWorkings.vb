@@ -122,6 +122,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
     ''' hands the OCI and journal results on.
     ''' </summary>
     Private Sub WizardProgress_CloseFromNext(ByVal sender As System.Object, ByVal e As PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             ErrorProvider.Clear()
             If clsData.gf_ValidateAllowProcessForm("GrpRestructuring", clsData.UserGroupId) = False Then
@@ -138,6 +139,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
             chkReversal.Checked = False
 
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
             pclsWMIForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtJournal.Text, cboPeriod, chkReversal, Me.Name, ErrorMesg, False, gsEvent)
             Dim blnOverWrite As Boolean = pclsWMIForeignExchangeReserve.blnGotOverWriteJr
             pclsWOCIMinorityShareofProfit.gs_ReversePreviousOCIJournal(chkReversal, cboEntity, cboGroup, cboPeriod, txtOCIEntry.Text, strOCIError, strOCIJournal, dgOCIResult, dgResult, blnOverWrite)
@@ -160,6 +162,7 @@ Partial Public Class W_PiecemealAssociatedDisposal
                                     IsDBNumberNull(cboOtherGoodwillOCISub.Text("Fin_OtherSubCategoryCode")), 0, IsDBNumberNull(numOtherGoodwillTax.Text), 0, False, 0, 0, 0)
             End With
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             If dgOCIResult.RowCount > 0 Then
                 Dim numGroup As New FMerge_NumberBox
@@ -196,8 +199,10 @@ Partial Public Class W_PiecemealAssociatedDisposal
                 End If
             End If
         Catch ex As Exception
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
             ' The wizard stays on this page.
             WizardProgress.IsValidating = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

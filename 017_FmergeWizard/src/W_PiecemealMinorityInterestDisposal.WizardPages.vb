@@ -403,6 +403,7 @@ Partial Public Class W_PiecemealMinorityInterestDisposal
     ''' transaction, writes the audit trail and hands the result to journal entry.
     ''' </summary>
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             If clsData.gf_ValidateAllowProcessForm("GrpRestructuring", clsData.UserGroupId) = False Then
                 WizardProgress.IsValidating = False
@@ -416,6 +417,7 @@ Partial Public Class W_PiecemealMinorityInterestDisposal
             chkReversal.Checked = False
 
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
             pclsWMIForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkReversal, Me.Name, ErrorMesg, False, gsEvent)
             With pclsWPiecemealAcquisitionGoodwill
                 .gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, iGoodWillCode, dtpDate, _
@@ -424,6 +426,7 @@ Partial Public Class W_PiecemealMinorityInterestDisposal
                 .gf_SaveGoodwill(dgAcquisitionII, "AddDisposal", cboPeriod, cboEntity, Me.Name, numInvestmentCost, numPercentage, 0, iGoodWillCode, dtpDate)
             End With
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             If dgResult.RowCount > 0 Then
                 Dim iYear As String = ""
@@ -446,6 +449,9 @@ Partial Public Class W_PiecemealMinorityInterestDisposal
                 End If
             End If
         Catch ex As Exception
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
+            WizardProgress.IsValidating = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

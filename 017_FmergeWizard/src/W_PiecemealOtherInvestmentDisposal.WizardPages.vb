@@ -512,6 +512,7 @@ Partial Public Class W_PiecemealOtherInvestmentDisposal
     ''' one transaction, then writes the audit trail and hands the result to journal entry.
     ''' </summary>
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
         Try
             ErrorProvider.Clear()
             If clsData.gf_ValidateAllowProcessForm("GrpRestructuring", clsData.UserGroupId) = False Then
@@ -526,12 +527,14 @@ Partial Public Class W_PiecemealOtherInvestmentDisposal
             chkReversal.Checked = False
 
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
             Dim pclsWMIForeignExchangeReserve As New clsWMIForeignExchangeReserve
             pclsWMIForeignExchangeReserve.gf_ReversePreviousJournal_SupportSchedule(cboGroup, cboEntity, dtpDate, txtAggregateCode2.Text, cboPeriod, chkReversal, Me.Name, ErrorMesg, False, gsEvent)
             pclsWPiecemealAcquisitionGoodwill.gf_SaveGoodwill(dgResult, "Result", cboPeriod, cboEntity, Me.Name, numCostDisp, numPercentage, 0, GoodWillCode, dtpDate, _
                                                               0, 0, 0, 0, IsDBNumberNull(numDisposalProceed.Text), 0, 0, 0, numGainLossDisposal, 0, _
                                                               0, txtAggregateCode2.Text, False, "", 0)
             clsConnection.gf_CommitTrans()
+            blnInTrans = False
 
             If dgResult.RowCount > 0 Then
                 Dim iYear As String = ""
@@ -554,6 +557,9 @@ Partial Public Class W_PiecemealOtherInvestmentDisposal
                 End If
             End If
         Catch ex As Exception
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
+            WizardProgress.IsValidating = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
