@@ -658,6 +658,7 @@ Partial Public Class clsBatchCashFlowExtra
         Catch ex As Exception
             ' Any unexpected error resets Progress to 0 and shows the exception text as the row's
             ' status.
+            If xlsAppExcel IsNot Nothing Then gf_KillExcelProcess(xlsAppExcel, xlsWkBkExcel)
             dgvDetail.Rows(intRow).Cells("Progress").Value = 0
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
             Return False
