@@ -440,6 +440,7 @@ Partial Public Class clsAutomationIntercoOffset
         Catch ex As Exception
             ' Any unexpected error is shown as the row's status, and the row counts as not
             ' imported.
+            If objApp IsNot Nothing Then gf_KillExcelProcess(objApp, objBook)
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
             Return False
         End Try

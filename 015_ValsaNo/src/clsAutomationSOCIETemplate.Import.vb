@@ -126,6 +126,8 @@ Partial Public Class clsAutomationSOCIETemplate
                                                     ByRef ProgressBar As System.Windows.Forms.ProgressBar, _
                                                     ByRef sFormName As String) As Boolean
         Dim bIsValid As Boolean = True
+        Dim xlApp As Excel.Application
+        Dim xlWb As Excel.Workbook
 
         Try
 
@@ -207,13 +209,12 @@ Partial Public Class clsAutomationSOCIETemplate
                 Exit Try
             End If
 
-            Dim xlApp As Excel.Application = New Excel.ApplicationClass
+            xlApp = New Excel.ApplicationClass
             ' Stops other programs' requests from being routed to this hidden instance while it
             ' holds the workbook.
             xlApp.IgnoreRemoteRequests = True
 
             'Microsoft Excel
-            Dim xlWb As Excel.Workbook
             Dim xlSheet As Excel.Worksheet
             xlWb = xlApp.Workbooks.Open(sFilePath)
 
@@ -534,6 +535,7 @@ Partial Public Class clsAutomationSOCIETemplate
             System.Windows.Forms.Application.DoEvents()
         Catch ex As Exception
             ' Any unexpected exception is reported and the import returns False.
+            If xlApp IsNot Nothing Then Call gf_KillExcelProcess(xlApp, xlWb)
             Call gclsError.gf_ErrorHandler(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error, True)
             bIsValid = False
         End Try

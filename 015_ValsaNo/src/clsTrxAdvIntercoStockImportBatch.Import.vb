@@ -19,6 +19,8 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
                                 , ByRef chkAllowReimport As CheckBox _
                                 , ByRef sFormName As String _
                                 , ByRef cboImportOption As DrateTix.FMerge_LookUp) As Boolean
+        Dim appExcel As Excel.Application
+        Dim wkbExcel As Excel.Workbook
 
         Try
 
@@ -94,11 +96,11 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
             Dim blnUnrealProf As Boolean = False
 
             'Open the selling excel file to check the worksheet
-            Dim appExcel As New Excel.Application
+            appExcel = New Excel.Application
             ' This Excel instance ignores DDE requests from other applications, so opening a
             ' workbook from Explorer is not routed into it while the import holds it.
             appExcel.IgnoreRemoteRequests = True
-            Dim wkbExcel As Excel.Workbook = appExcel.Workbooks.Open(fileExcel.Text)
+            wkbExcel = appExcel.Workbooks.Open(fileExcel.Text)
 
             ' After the loop, strWorksheet holds the last worksheet enumerated. That same variable
             ' is passed to the calls below.
@@ -371,6 +373,7 @@ Partial Public Class clsTrxAdvIntercoStockImportBatch
         Catch ex As Exception
             ' Any exception ends only this file. Its message replaces the status text, and the row
             ' keeps its current back colour.
+            If appExcel IsNot Nothing Then FMergeBusiness.clsExtended.gf_KillExcelProcess(appExcel, wkbExcel)
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
             Return False
         End Try

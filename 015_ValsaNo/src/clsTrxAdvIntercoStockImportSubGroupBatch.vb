@@ -57,6 +57,8 @@ Public Class clsTrxAdvIntercoStockImportSubGroupBatch
     ''' </summary>
     Public Function gf_ImportAdvIntercoStockTrans(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef strDirectory As String, ByRef intRow As Integer, ByRef chkAllowReimport As CheckBox, ByRef sFormName As String, ByRef cboImportOption As DrateTix.FMerge_LookUp) As Boolean
         Dim rngWS As Microsoft.Office.Interop.Excel.Worksheet
+        Dim appExcel As Microsoft.Office.Interop.Excel.ApplicationClass
+        Dim wkBk As Microsoft.Office.Interop.Excel.Workbook
 
         Try
 
@@ -113,12 +115,12 @@ Public Class clsTrxAdvIntercoStockImportSubGroupBatch
             blnFoundUnrealedProfWS = False
 
             'Get Last Row 
-            Dim appExcel As New Microsoft.Office.Interop.Excel.ApplicationClass
+            appExcel = New Microsoft.Office.Interop.Excel.ApplicationClass
             ' Stops this hidden Excel instance from taking DDE requests from other applications.
             ' Without it, a file the user opens meanwhile could load into this instance and be
             ' closed with it.
             appExcel.IgnoreRemoteRequests = True
-            Dim wkBk As Microsoft.Office.Interop.Excel.Workbook = appExcel.Workbooks.Open(txtFileNme.Text)
+            wkBk = appExcel.Workbooks.Open(txtFileNme.Text)
             ' Sheet names are matched case-insensitively against the names the export class
             ' defines, so import and export stay in step.
             For Each rngWS In wkBk.Worksheets
@@ -398,6 +400,7 @@ Public Class clsTrxAdvIntercoStockImportSubGroupBatch
         Catch ex As Exception
             ' Any exception ends the row with its message as the status. The background colour is
             ' not changed here.
+            If appExcel IsNot Nothing Then Call FMergeBusiness.clsExtended.gf_KillExcelProcess(appExcel, wkBk)
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
             Return False
         End Try

@@ -1097,6 +1097,8 @@ Public Class clsTrxCompareExpectedBatch
                                              ByRef chkAllowReimport As CheckBox, _
                                              ByRef sFormName As String, _
                                              ByRef cboVersion As FMerge_LookUp) As Boolean
+        Dim objExcelApp As Excel.Application
+        Dim objExcelWb As Excel.Workbook
         Try
 
             'Expected Result Wrkshet Work Variable
@@ -1142,8 +1144,6 @@ Public Class clsTrxCompareExpectedBatch
             Dim strEntMapGroupCodeExpectedL3 As String
             Dim strEntMapGroupCodeExpectedL4 As String
 
-            Dim objExcelApp As Excel.Application
-            Dim objExcelWb As Excel.Workbook
             Dim objWs As Excel.Worksheet
 
             Dim sErrorMsg As String
@@ -1545,6 +1545,7 @@ Public Class clsTrxCompareExpectedBatch
 
         Catch ex As Exception
             ' An exception shows its own message in Status but does not recolour the cell.
+            If objExcelApp IsNot Nothing Then gf_KillExcelProcess(objExcelApp, objExcelWb)
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
             gf_ImportCompareExpected = False
         End Try
