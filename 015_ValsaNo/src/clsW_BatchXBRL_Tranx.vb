@@ -590,6 +590,7 @@ Public Class clsW_BatchXBRL_Tranx
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            Return False
         End Try
     End Function
 
@@ -697,6 +698,7 @@ Public Class clsW_BatchXBRL_Tranx
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, False)
+            Return False
         End Try
 
     End Function
