@@ -95,7 +95,7 @@ Public Class M_XBRL_Set
         With pclsMXBRLSet
             If .gf_ValidateUserSecurities(True) = True Then
                 If .gf_Validate(ErrorProvider, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL, sFinCode) = True Then
-                    Call .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL, Me.Name)
+                    If Not .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL, Me.Name) Then Exit Sub
                     mblnDirty = Modified.No
                     Me.Close()
                 End If
@@ -108,7 +108,7 @@ Public Class M_XBRL_Set
         With pclsMXBRLSet
             If .gf_ValidateUserSecurities(True) = True Then
                 If .gf_Validate(ErrorProvider, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL, sFinCode) = True Then
-                    Call .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL, Me.Name)
+                    If Not .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL, Me.Name) Then Exit Sub
 
                     Call .gf_ClearForm(Me)
                     Call .gf_IntializeForm(dgvSummary, cboCurrency, cboMethodBS, cboMethodPL)
@@ -139,7 +139,7 @@ Public Class M_XBRL_Set
             If gf_NavigateRecord(mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 If .gf_ValidateUserSecurities(True) = True Then
                     If .gf_Validate(ErrorProvider, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL, sFinCode) = True Then
-                        Call .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL, Me.Name)
+                        If Not .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL, Me.Name) Then Exit Sub
                         Call .gf_IntializeForm(dgvSummary, cboCurrency, cboMethodBS, cboMethodPL)
                         Call .gf_ClearForm(Me)
                         sFinCode = ""
@@ -157,7 +157,7 @@ Public Class M_XBRL_Set
             If gf_NavigateRecord(mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 If .gf_ValidateUserSecurities(True) = True Then
                     If .gf_Validate(ErrorProvider, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL, sFinCode) = True Then
-                        Call .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL, Me.Name)
+                        If Not .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboCurrency, cboMethodBS, cboMethodPL, Me.Name) Then Exit Sub
                         Call .gf_IntializeForm(dgvSummary, cboCurrency, cboMethodBS, cboMethodPL)
                         Call .gf_ClearForm(Me)
                         sFinCode = ""

@@ -91,7 +91,7 @@ Public Class M_XBRL_ShareItem
             If Not .gf_ValidateUserSecurities(True) Then Exit Sub
             If .gf_Validate(ErrorProvider, cboXBRLSet, txtElementID, sFinCode) Then
 
-                .gf_SaveRecord(sFinCode, cboXBRLSet, txtElementID, Me.Name)
+                If Not .gf_SaveRecord(sFinCode, cboXBRLSet, txtElementID, Me.Name) Then Exit Sub
                 mblnDirty = Modified.No
                 Me.Close()
             End If
@@ -102,7 +102,7 @@ Public Class M_XBRL_ShareItem
             If Not .gf_ValidateUserSecurities(True) Then Exit Sub
             If .gf_Validate(ErrorProvider, cboXBRLSet, txtElementID, sFinCode) Then
 
-                .gf_SaveRecord(sFinCode, cboXBRLSet, txtElementID, Me.Name)
+                If Not .gf_SaveRecord(sFinCode, cboXBRLSet, txtElementID, Me.Name) Then Exit Sub
                 .gf_ClearForm(Me)
                 .gf_IntializeForm(dgvSummary, cboXBRLSet)
                 gs_ClearForm()
@@ -137,7 +137,7 @@ Public Class M_XBRL_ShareItem
                 End If
                 If .gf_Validate(ErrorProvider, cboXBRLSet, txtElementID, sFinCode) Then
 
-                    .gf_SaveRecord(sFinCode, cboXBRLSet, txtElementID, Me.Name)
+                    If Not .gf_SaveRecord(sFinCode, cboXBRLSet, txtElementID, Me.Name) Then Exit Sub
                     .gf_ClearForm(Me)
                     .gf_IntializeForm(dgvSummary, cboXBRLSet)
                     gs_ClearForm()
@@ -160,7 +160,7 @@ Public Class M_XBRL_ShareItem
                 End If
                 If .gf_Validate(ErrorProvider, cboXBRLSet, txtElementID, sFinCode) Then
 
-                    .gf_SaveRecord(sFinCode, cboXBRLSet, txtElementID, Me.Name)
+                    If Not .gf_SaveRecord(sFinCode, cboXBRLSet, txtElementID, Me.Name) Then Exit Sub
                     .gf_ClearForm(Me)
                     .gf_IntializeForm(dgvSummary, cboXBRLSet)
                     gs_ClearForm()

@@ -136,7 +136,7 @@ Public Class M_XBRL_SubCategory
         With pclsMXBRLSubCategory
             If .gf_ValidateUserSecurities(True) = True Then
                 If .gf_Validate(ErrorProvider, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal, sFinCode) = True Then
-                    .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal, Name)
+                    If Not .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal, Name) Then Exit Sub
                     mblnDirty = Modified.No
                     Me.Close()
                 End If
@@ -148,7 +148,7 @@ Public Class M_XBRL_SubCategory
         With pclsMXBRLSubCategory
             If .gf_ValidateUserSecurities(True) = True Then
                 If .gf_Validate(ErrorProvider, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal, sFinCode) = True Then
-                    .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal, Name)
+                    If Not .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal, Name) Then Exit Sub
 
                     .gf_ClearForm(Me)
                     .gf_IntializeForm(dgvSummary, cboXBRLSet)
@@ -185,7 +185,7 @@ Public Class M_XBRL_SubCategory
             If gf_NavigateRecord(mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 If .gf_ValidateUserSecurities(True) = True Then
                     If .gf_Validate(ErrorProvider, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal, sFinCode) = True Then
-                        .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal, Name)
+                        If Not .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal, Name) Then Exit Sub
 
                         .gf_ClearForm(Me)
                         ' The summary grid is reloaded after the save, so iCurRow then indexes the
@@ -208,7 +208,7 @@ Public Class M_XBRL_SubCategory
             If gf_NavigateRecord(mblnDirty) = Windows.Forms.DialogResult.Yes Then
                 If .gf_ValidateUserSecurities(True) = True Then
                     If .gf_Validate(ErrorProvider, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal, sFinCode) = True Then
-                        .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal, Name)
+                        If Not .gf_SaveRecord(sFinCode, txtCode, txtDescription, cboXBRLSet, cboXBRLMainCat, txtElementID, txtElementText, chkIsTotal, Name) Then Exit Sub
 
                         .gf_ClearForm(Me)
                         .gf_IntializeForm(dgvSummary, cboXBRLSet)
