@@ -56,7 +56,7 @@ Partial Public Class W_NTA_TemplateSetup
                             strFormulaNewColumnCode = "=SUM("
                             ' The result is indexed at the same positions as strOldFormula, so
                             ' both strings must line up character for character. An "l" is taken
-                            ' as the start of a reference, and the run of "1" after it as part of
+                            ' as the start of a reference, and the run of "l" after it as part of
                             ' the same reference.
                             strTemp = pclsMTemplateSetupDetail.gf_ValidateString(strOldFormula)
                             Dim iIndexChar1 As Integer = 0
@@ -70,7 +70,7 @@ Partial Public Class W_NTA_TemplateSetup
                                 End If
                             Next
                             For ii = iIndexChar2 + 1 To strTemp.Length - 1
-                                If strTemp(ii) <> "1" Then
+                                If strTemp(ii) <> "l" Then
                                     iIndexChar1 = ii
                                     iIndexChar3 = ii - 1
                                     Exit For
@@ -87,7 +87,7 @@ Partial Public Class W_NTA_TemplateSetup
 
                             iStartRowColumnCode = 0
                             For ii = strColumnCode.Length - 1 To 0 Step -1
-                                iStartRowColumnCode = Asc(strColumnCode.Chars(ii)) - 65
+                                iStartRowColumnCode += Asc(strColumnCode.Chars(ii)) - 65
                                 'Check wether i get one A or more (AA... or AAA....)
                                 If strColumnCode.Chars(ii).ToString.ToLower = "a" Then
                                     iStartRowColumnCode += 91
@@ -133,7 +133,7 @@ Partial Public Class W_NTA_TemplateSetup
 
                             If iIndexChar2 > 0 Then
                             For ii = iIndexChar2 + 1 To strTemp.Length - 1
-                                If strTemp(ii) <> "1" Then
+                                If strTemp(ii) <> "l" Then
                                     iIndexChar1 = ii
                                     iIndexChar3 = ii - 1
                                     Exit For
@@ -152,7 +152,7 @@ Partial Public Class W_NTA_TemplateSetup
                             iStartRowColumnCode = 0
                             'Check wether i get one A or more (AA... or AAA....)
                             For ii = strColumnCode.Length - 1 To 0 Step -1
-                                iStartRowColumnCode = Asc(strColumnCode.Chars(ii)) - 65
+                                iStartRowColumnCode += Asc(strColumnCode.Chars(ii)) - 65
                                 'Check wether i get one A or more (AA... or AAA....)
                                 If strColumnCode.Chars(ii).ToString.ToLower = "a" Then
                                     iStartRowColumnCode += 91
@@ -209,7 +209,7 @@ Partial Public Class W_NTA_TemplateSetup
                                                 'Get the 1st In the condition 
                                                 'ex: condition l1:l2, if first is l1 get the  condition 2
                                                 For iPos = iIndexChar2 + 1 To strTemp.Length - 1
-                                                    If strTemp(iPos) <> "1" Then
+                                                    If strTemp(iPos) <> "l" Then
                                                         iIndexChar3 = iPos - 1
                                                         Exit For
                                                     End If
@@ -225,7 +225,7 @@ Partial Public Class W_NTA_TemplateSetup
 
                                                 iStartRowColumnCode = 0
                                                 For iPos = strColumnCode.Length - 1 To 0 Step -1
-                                                    iStartRowColumnCode = Asc(strColumnCode.Chars(iPos)) - 65
+                                                    iStartRowColumnCode += Asc(strColumnCode.Chars(iPos)) - 65
                                                     'Check whether i get one A or more (AA... or AAA....)
                                                     If strColumnCode.Chars(iPos).ToString.ToLower = "a" Then
                                                         iStartRowColumnCode += 91

@@ -73,7 +73,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
                                 Dim lngEscalation As Integer = 0
                                 For j As Integer = 0 To strColumnCodeList.Length - 1
                                     ' A position marked "l" starts a column reference, and the run
-                                    ' of "1" markers right after it is read as part of the same
+                                    ' of "l" markers right after it is read as part of the same
                                     ' reference.
                                     If strColumnCodeList.Chars(j) = "l" Then
                                         lngLowEscalation = j
@@ -83,7 +83,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
                                 ' lngStartIndex ends at the first position after that run, where
                                 ' copying resumes.
                                 For J As Integer = lngLowEscalation + 1 To strColumnCodeList.Length - 1
-                                    If strColumnCodeList.Chars(J) <> "1" Then
+                                    If strColumnCodeList.Chars(J) <> "l" Then
                                         lngStartIndex = J
                                         lngEscalation = J - 1
                                         Exit For
@@ -101,7 +101,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
                                 lngIndexResult = 0
                                 For J As Integer = strResult.Length - 1 To 0 Step -1
                                     'Assign the initial column index
-                                    lngIndexResult = Asc(strResult.Chars(J)) - 65
+                                    lngIndexResult += Asc(strResult.Chars(J)) - 65
 
                                     If strResult.Chars(J).ToString.ToLower = "a" Then
                                         'Add a to resolve the length of column: letter A-Z
@@ -165,7 +165,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
                                 ' The SUM branch rewrites only the first two references, and
                                 ' everything after the second is copied as is below.
                                 For J As Integer = lngLowEscalation + 1 To strColumnCodeList.Length - 1
-                                    If strColumnCodeList.Chars(J) <> "1" Then
+                                    If strColumnCodeList.Chars(J) <> "l" Then
                                         lngStartIndex = J
                                         lngEscalation = J - 1
                                         Exit For
@@ -184,7 +184,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
                                 lngIndexResult = 0
                                 For J As Integer = strResult.Length - 1 To 0 Step -1
                                     'Assign the initial column index
-                                    lngIndexResult = Asc(strResult.Chars(J)) - 65
+                                    lngIndexResult += Asc(strResult.Chars(J)) - 65
 
                                     If strResult.Chars(J).ToString.ToLower = "a" Then
                                         'Add a to resolve the length of column: letter A-Z
@@ -237,8 +237,8 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
                                 ' A non-SUM formula with no "l" marker is left unchanged.
                                 If strColumnCodeList.Contains("l") = True Then
                                     ' Characters not marked "l" are copied verbatim. Each run of
-                                    ' "l" is replaced by one shifted letter computed at its first
-                                    ' position.
+                                    ' "l" is replaced by one shifted column code computed at its
+                                    ' first position.
                                     For j As Integer = 0 To strColumnCodeList.Length - 1
                                         If strColumnCodeList.Chars(j) <> "l" Then
                                             strFormulaData &= strFormula.Chars(j)
@@ -248,7 +248,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
                                                     lngLowEscalation = j
                                                     Dim lngEscalation As Integer = strColumnCodeList.Length - 1
                                                     For J2 As Integer = j + 1 To strColumnCodeList.Length - 1
-                                                        If strColumnCodeList.Chars(J2) <> "1" Then
+                                                        If strColumnCodeList.Chars(J2) <> "l" Then
                                                             lngEscalation = J2 - 1
                                                             Exit For
                                                         End If
@@ -266,7 +266,7 @@ Partial Public Class W_NTA_TemplateSetup : Inherits System.Windows.Forms.Form
                                                     lngIndexResult = 0
                                                     For J2 As Integer = strResult.Length - 1 To 0 Step -1
                                                         'Assign the initial column index
-                                                        lngIndexResult = Asc(strResult.Chars(J2)) - 65
+                                                        lngIndexResult += Asc(strResult.Chars(J2)) - 65
 
                                                         If strResult.Chars(J2).ToString.ToLower = "a" Then
                                                             'Add a to resolve the length of column: letter A-Z

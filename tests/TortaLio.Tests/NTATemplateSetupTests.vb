@@ -76,4 +76,34 @@ Public Class NTATemplateSetupTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PastedColumnsShiftTwoLetterReferencesAsAWhole()
+        Dim asm As Assembly = Assembly.LoadFrom(GetType(TortaLio.W_NTA_TemplateSetup).Assembly.Location)
+        Using frm As Form = CType(asm.CreateInstance("TortaLio.W_NTA_TemplateSetup"), Form)
+            Run(frm, "W_NTA_TemplateSetup_Load", Nothing, EventArgs.Empty)
+            Dim dg As DrateTix.FMerge_DataGridViewEntry = CType(frm.Controls.Find("dgFormula", True)(0), DrateTix.FMerge_DataGridViewEntry)
+            For Each sColumn As String In New String() {"No", "Edit", "C2", "C3", "C4", "C5", "B", "C"}
+                dg.Columns.Add(sColumn, sColumn)
+            Next
+            dg.Rows.Add(1)
+            dg.CurrentCell = dg.Rows(0).Cells("C")
+            frm.GetType().GetField("blnCopyColumn", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(frm, True)
+
+            ' Column B (grid column 6) is pasted into grid column 7, one column to the right.
+            For Each sFunction As String In New String() {"pgColumnValidatedAndChangeFormula", "pgAllColumnValidatedAndChangeFormula"}
+                Dim dtbl As New DataTable
+                dtbl.Columns.Add("ColumnCode") : dtbl.Columns.Add("ExtraType") : dtbl.Columns.Add("Formula")
+                dtbl.Rows.Add("B", "Formula", "=SUM(AB7:AC7)")
+                dtbl.Rows.Add("B", "Formula", "=AB7+B7")
+                If sFunction = "pgColumnValidatedAndChangeFormula" Then
+                    Run(frm, sFunction, dtbl, False, False)
+                Else
+                    Run(frm, sFunction, dtbl, 7)
+                End If
+                Assert.Equal("=SUM(AC7:AD7)", dtbl.Rows(0)("Formula"))
+                Assert.Equal("=AC7+C7", dtbl.Rows(1)("Formula"))
+            Next
+        End Using
+    End Sub
+
 End Class
