@@ -93,17 +93,18 @@ Partial Public Class clsJournalEntry
                 End If
             Next
 
+            ' The difference is taken from the totals before they are rounded, and keeps its
+            ' decimals. For example, debits of 1250.40 and credits of 1249.60 both show 1,250, and
+            ' the difference shows 0.80.
+            txtDiff.Text = FormatNumber(CDbl(txtTotalDebit.Text) - CDbl(txtTotalCredit.Text), True)
+            txtDiff.TextAlign = HorizontalAlignment.Right
+
             ' FormatNumber with False asks for 0 decimals, so the totals show as whole numbers.
             txtTotalDebit.Text = FormatNumber(txtTotalDebit.Text, False)
             txtTotalDebit.TextAlign = HorizontalAlignment.Right
 
             txtTotalCredit.Text = FormatNumber(txtTotalCredit.Text, False)
             txtTotalCredit.TextAlign = HorizontalAlignment.Right
-
-            ' The difference is taken from the rounded totals already shown. For example, debits
-            ' of 1250.40 and credits of 1249.60 both show 1,250, so the difference shows 0.
-            txtDiff.Text = FormatNumber(CDbl(txtTotalDebit.Text) - CDbl(txtTotalCredit.Text), False)
-            txtDiff.TextAlign = HorizontalAlignment.Right
 
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)

@@ -41,16 +41,16 @@ Partial Public Class clsJournalEntryAddSgmt
                     End If
                 End If
             Next
+            ' The differences are taken from the plain totals, before they are rounded to whole
+            ' numbers below, and keep their decimals.
+            txtDiff.Text = clsExtended.FormatNumber(txtTotalDebit.Text - txtTotalCredit.Text, True)
+            txtBal.Text = clsExtended.FormatNumber(txtTotalDr.Text - txtTotalCr.Text, True)
             ' Formatting waits until the loop ends, so each addition above works on a plain number
             ' with no separators.
             txtTotalDebit.Text = clsExtended.FormatNumber(txtTotalDebit.Text, False)
             txtTotalCredit.Text = clsExtended.FormatNumber(txtTotalCredit.Text, False)
             txtTotalDr.Text = clsExtended.FormatNumber(txtTotalDr.Text, False)
             txtTotalCr.Text = clsExtended.FormatNumber(txtTotalCr.Text, False)
-            ' The difference is taken from the text already formatted above, so it depends on
-            ' those strings still converting back to numbers.
-            txtDiff.Text = clsExtended.FormatNumber(txtTotalDebit.Text - txtTotalCredit.Text, False)
-            txtBal.Text = clsExtended.FormatNumber(txtTotalDr.Text - txtTotalCr.Text, False)
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)
         End Try
