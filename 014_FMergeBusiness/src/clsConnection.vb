@@ -51,11 +51,10 @@ Public Class clsConnection
     Public Shared Sub gf_CommitTrans()
         Try
             ' Commit comes before Close, because closing first would roll the work back.
-            ' Exceptions go to gclsError and are not rethrown, so the caller cannot tell that the
-            ' commit failed.
+            ' A failed commit is rethrown into the caller's Catch, as a failed gf_BeginTrans is.
             objSQLTransaction.Commit()
         Catch ex As Exception
-            gclsError.gf_ErrorHandler(ex, True)
+            Throw
         Finally
             If Not objSQLConnection Is Nothing Then objSQLConnection.Close()
             If Not objSQLTransaction Is Nothing Then objSQLTransaction.Dispose()
@@ -68,7 +67,7 @@ Public Class clsConnection
     '---END---
     Public Shared Sub gf_RollbackTrans()
         Try
-            ' Exceptions here also go to gclsError and are not rethrown.
+            ' Exceptions here go to gclsError and are not rethrown.
             objSQLTransaction.Rollback()
         Catch ex As Exception
             gclsError.gf_ErrorHandler(ex, True)

@@ -46,6 +46,14 @@ Public Class BusinessRulesTests
         Assert.True(clsConnection.gf_LoadLocalConnection(sFolder))
     End Sub
 
+    <Fact>
+    Public Sub CommitThatFailsReachesTheCallersCatch()
+        ' No transaction is open here, so the commit fails; the caller must not go on as if saved.
+        Using New MessageBoxCloser
+            Assert.ThrowsAny(Of Exception)(Sub() clsConnection.gf_CommitTrans())
+        End Using
+    End Sub
+
     <Theory>
     <InlineData(Nothing, 0.0)>
     <InlineData("", 0.0)>
