@@ -5,6 +5,7 @@ Partial Public Class clsImport
 
     Public Function gf_DropData(ByRef lDataSet As DataSet) As Boolean
         Try
+            gf_DropData = True
             With lDataSet
                 ' Only the first table is read; with no table or no rows, nothing is dropped.
                 If .Tables.Count > 0 Then
@@ -13,17 +14,21 @@ Partial Public Class clsImport
                             Dim vSql As String
                             For i As Integer = 0 To .Rows.Count - 1
                                 ' One DROP is sent per row, using that row's Name column. A
-                                ' failing drop jumps to the Catch, so the tables named in later
-                                ' rows stay.
+                                ' failing drop makes the result False, and the tables named in
+                                ' later rows are still dropped.
                                 vSql = "DROP TABLE " & .Rows(i).Item("Name")
-                                Call clsConnection.gf_ExecuteDataset(vSql)
+                                Try
+                                    Call clsConnection.gf_ExecuteDataset(vSql)
+                                Catch ex As Exception
+                                    gf_DropData = False
+                                End Try
                             Next
                         End If
                     End With
                 End If
             End With
-            Return True
         Catch ex As Exception
+            gf_DropData = False
 
         End Try
     End Function
