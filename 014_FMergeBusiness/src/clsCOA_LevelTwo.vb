@@ -812,6 +812,7 @@ ExitHere:
 
             ' Commit Transaction
             gf_CommitTrans()
+            gf_DeleteRecord = True
 
             ' This runs only when no branch jumped to ExitHere. Full progress and green status
             ' mean the row's transaction was committed.
