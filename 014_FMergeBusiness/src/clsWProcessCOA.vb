@@ -1092,7 +1092,7 @@ Public Class clsWProcessCOA
                 gf_DropPreviousTable()
                 gf_DeleteMTableSequence()
 
-                sTempDBTableName = "Trx_" & gCompanyCode & "_" & cboEntity.Text("Fin_Entity_Main_Code") & "_" & Now.Year & "_" & Now.Month & "_" & Now.Day & "_" & Now.Hour & "_" & Now.Minute & "_" & Now.Second & "_" & Now.Millisecond
+                sTempDBTableName = "Trx_" & gCompanyCode & "_" & gLoginId & "_" & cboEntity.Text("Fin_Entity_Main_Code") & "_" & Now.Year & "_" & Now.Month & "_" & Now.Day & "_" & Now.Hour & "_" & Now.Minute & "_" & Now.Second & "_" & Now.Millisecond
 
                 sSQL = "CREATE TABLE " & sTempDBTableName & "("
 
@@ -1177,7 +1177,7 @@ Public Class clsWProcessCOA
             gf_DropPreviousTable()
             gf_DeleteMTableSequence()
 
-            sTempDBTableName = "Trx_" & gCompanyCode & "_" & cboEntity.Text("Fin_Entity_Main_Code") & "_" & Now.Year & "_" & Now.Month & "_" & Now.Day & "_" & Now.Hour & "_" & Now.Minute & "_" & Now.Second & "_" & Now.Millisecond
+            sTempDBTableName = "Trx_" & gCompanyCode & "_" & gLoginId & "_" & cboEntity.Text("Fin_Entity_Main_Code") & "_" & Now.Year & "_" & Now.Month & "_" & Now.Day & "_" & Now.Hour & "_" & Now.Minute & "_" & Now.Second & "_" & Now.Millisecond
 
             sSQL = "CREATE TABLE " & sTempDBTableName & "("
 
@@ -1420,8 +1420,12 @@ Public Class clsWProcessCOA
                         If .Rows.Count > 0 Then
                             For i = 0 To .Rows.Count - 1
                                 Try
-                                    sSQL = "DROP TABLE " & .Rows(i)("Fin_TableName")
-                                    clsConnection.gf_ExecuteDataset(sSQL)
+                                    ' Only this user's own earlier tables in this group are dropped;
+                                    ' another user's import may still be reading its table.
+                                    If CStr(.Rows(i)("Fin_TableName")).StartsWith("Trx_" & gCompanyCode & "_" & gLoginId & "_") Then
+                                        sSQL = "DROP TABLE " & .Rows(i)("Fin_TableName")
+                                        clsConnection.gf_ExecuteDataset(sSQL)
+                                    End If
                                 Catch ex As Exception
 
                                 End Try
@@ -1439,12 +1443,13 @@ Public Class clsWProcessCOA
 
     Public Function gf_DeleteMTableSequence() As Boolean
         Try
-            Dim ds As DataSet
             Dim sSQL As String
 
-            sSQL = "DELETE FROM M_TableSequence WHERE Fin_UpdateSeq = '999999'"
+            ' Only this user's rows in this group go, as gf_DropPreviousTable drops only this
+            ' user's tables.
+            sSQL = "DELETE FROM M_TableSequence WHERE Fin_UpdateSeq = '999999' AND LEFT(Fin_TableName, LEN(@sPrefix)) = @sPrefix"
 
-            ds = clsConnection.gf_ExecuteDataset(sSQL)
+            clsConnection.gf_ExecuteStoredProcedure(True, CommandType.Text, sSQL, New SqlParameter("@sPrefix", "Trx_" & gCompanyCode & "_" & gLoginId & "_"))
 
         Catch ex As Exception
 
