@@ -170,7 +170,8 @@ Public Class clsWMIForex
                     With .Tables(0)
                         If .Rows.Count > 0 Then
                             ' If no period is found, strPeriod keeps "0", so the previous-rate
-                            ' lookup finds no row and that rate stays 0.
+                            ' lookup finds no row, that rate stays 0 and the income-statement
+                            ' term is skipped.
                             If Not IsDBNull(.Rows(0)(0)) Then strPeriod = .Rows(0)(0)
                         End If
                     End With
@@ -227,7 +228,7 @@ Public Class clsWMIForex
             Total_Forex_NCI = prmTotal_Output_NCI.Value
 
             If Total_Forex_NCI <> 0 Then
-                If Not TotalBegImportDebit = 0 Then
+                If Not TotalBegImportDebit = 0 And Not TotalPrevImportRate = 0 Then
                     ' This is the NCI total times the rate change. Example: 1,000 × (14,200 −
                     ' 14,500) = −300,000.
                     dblIncomeStatement = (Total_Forex_NCI * (TotalPrevImportRate - TotalBegImportDebit))
