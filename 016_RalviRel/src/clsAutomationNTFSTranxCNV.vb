@@ -250,7 +250,7 @@ Public Class clsAutomationNTFSTranxCNV
                                 gclsError.gf_ErrorHandler("Import failed.", MessageBoxButtons.OK, MessageBoxIcon.Error, True)
                                 ProgressBar.Value = 0
                                 gf_ImportNTFSSubTranxCNV = False
-
+                                Exit Function
                             End If
 
                             'Import Add Conversion Record
