@@ -170,6 +170,8 @@ Public Class Rpt_Container
     ''' saves, quits and kills the Excel process, and opens the file if asked.
     ''' </summary>
     Private Sub ExportToExcelToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExportToExcelToolStripMenuItem.Click
+        Dim objApp As Excel.ApplicationClass
+        Dim objBooks As Excel.Workbook
         Try
 
 
@@ -211,8 +213,8 @@ Public Class Rpt_Container
                     ' MsgBoxResult.Yes share the value 6, so the later comparison holds.
                     lngMessage = MessageBox.Show(resourcesString.GetString("ExportExcel"), Application.ProductName + " " + Application.ProductVersion, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
 
-                    Dim objApp As New Excel.ApplicationClass
-                    Dim objBooks As Excel.Workbook = objApp.Workbooks.Open(SaveFileDialog.FileName)
+                    objApp = New Excel.ApplicationClass
+                    objBooks = objApp.Workbooks.Open(SaveFileDialog.FileName)
                     Dim objSheet As Excel.Worksheet
                     objApp.Visible = False
 
@@ -567,6 +569,18 @@ Public Class Rpt_Container
                 End If
             Next
         Catch ex As Exception
+            ' Excel still open from a step that threw is closed without saving, quit and its
+            ' process ended, so no hidden Excel keeps the file.
+            If objApp IsNot Nothing Then
+                Try
+                    If objBooks IsNot Nothing Then objBooks.Close(False)
+                    objApp.Quit()
+                    Dim iProcessId As IntPtr
+                    GetWindowThreadProcessId(objApp.Hwnd, iProcessId)
+                    System.Diagnostics.Process.GetProcessById(iProcessId.ToInt32).Kill()
+                Catch
+                End Try
+            End If
             ' Only this exact English wording for a file-in-use error is replaced with the shorter
             ' message. Every other message is shown unchanged.
             Dim strError = ex.Message
