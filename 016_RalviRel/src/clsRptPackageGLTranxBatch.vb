@@ -1013,10 +1013,10 @@ Quit:
                                   ByRef txtFileName As DrateTix.FMerge_TextBox, _
                                   ByRef chkDoNotRemove As System.Windows.Forms.CheckBox, _
                                   ByRef sErrorMsg As String) As Boolean
+        Dim ExcelApp As Microsoft.Office.Interop.Excel.Application
+        Dim ExcelAppL1 As Microsoft.Office.Interop.Excel.Application
+        Dim ExcelWkBk As Microsoft.Office.Interop.Excel.Workbook
         Try
-            Dim ExcelApp As Microsoft.Office.Interop.Excel.Application
-            Dim ExcelAppL1 As Microsoft.Office.Interop.Excel.Application
-            Dim ExcelWkBk As Microsoft.Office.Interop.Excel.Workbook
             Dim ExcelsheetReportName As Microsoft.Office.Interop.Excel.Worksheet
             Dim dSDataSet As DataSet
             Dim ExcelWkBkL1 As Microsoft.Office.Interop.Excel.Workbook
@@ -1282,6 +1282,14 @@ Quit:
 
 Quit:
         Catch ex As Exception
+            ' Quits the Excel instance still open, the second once it has started, else the
+            ' first, without saving, so its workbooks are not left locked.
+            If ExcelAppL1 IsNot Nothing Then
+                Call gf_KillExcelProcess(ExcelAppL1, Nothing)
+            ElseIf ExcelApp IsNot Nothing Then
+                ExcelApp.DisplayAlerts = False
+                Call gf_KillExcelProcess(ExcelApp, Nothing)
+            End If
             sErrorMsg = ex.Message
             gf_InitializeExcel = False
         End Try
