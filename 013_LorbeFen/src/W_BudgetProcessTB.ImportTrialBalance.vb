@@ -589,6 +589,7 @@ Partial Public Class W_BudgetProcessTB
         Catch lexErr As Exception
             'Rollback if there is a problem during the import
             clsConnection.gf_RollbackTrans()
+            pclsWBudgetProcessTB.gf_DropTable()
 
         End Try
 

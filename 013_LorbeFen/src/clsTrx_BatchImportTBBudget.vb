@@ -452,6 +452,7 @@ Public Class clsTrx_BatchImportTBBudget
 
         Catch ex As Exception
             If blnInTrans Then clsConnection.gf_RollbackTrans()
+            pclsWBudgetProcessTB.gf_DropTable()
             ' Any exception leaves its message in the row's Status cell and the row reports
             ' failure.
             dgvDetail.Rows(intRow).Cells("Status").Value = ex.Message.ToString
