@@ -188,17 +188,21 @@ Public Class W_ProcessOtherInvestmentDisposal
 
 #Region "Common function"
     Private Sub gf_GenerateJournal()
+        Dim blnInTrans As Boolean = False
         Try
             strJournalNo = ""
             clsConnection.gf_BeginTrans()
+            blnInTrans = True
             If pclsWProcessOtherInvestmentDisposal.gf_ClearDuplicateAssociateTB(cboEntity, DispDate) = False Then
                 clsConnection.gf_RollbackTrans()
+                blnInTrans = False
                 WizardStep0.NextTo(WizardStep2)
                 Exit Sub
             End If
 
             If pclsWProcessOtherInvestmentDisposal.gf_ImportDisposalTB(txtLocation, cboEntity, ProgressBarCOA, DispDate, cboGroup, txtPLCurRate, txtCurRate) = False Then
                 clsConnection.gf_RollbackTrans()
+                blnInTrans = False
                 WizardStep0.NextTo(WizardStep2)
                 Exit Sub
             Else
@@ -232,6 +236,7 @@ Public Class W_ProcessOtherInvestmentDisposal
                 ' rolled back, so the generated journal is not kept; only the grid rows reach the
                 ' journal entry screen. Reading after the rollback would find no rows.
                 clsConnection.gf_RollbackTrans()
+                blnInTrans = False
                 ProgressBarCOA.Value = ProgressBarCOA.Value + 1
                 WizardStep0.NextTo(WizardStep6)
 
@@ -243,7 +248,7 @@ Public Class W_ProcessOtherInvestmentDisposal
                     Dim c As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(strDllClass & ".exe")
                     Dim frm As Form = Nothing, t As Type = Nothing
                     ' With throwOnError True a missing type throws rather than returning Nothing;
-                    ' the outer Catch then ends the method silently.
+                    ' the outer Catch then shows the error.
                     t = c.GetType(strDllClass & "." & strClass, True, True)
                     If Not (t Is Nothing) Then
                         frm = CType(Activator.CreateInstance(t), Form)
@@ -257,12 +262,17 @@ Public Class W_ProcessOtherInvestmentDisposal
             Else
                 ' A failed generation rolls back and returns to the processing type page.
                 clsConnection.gf_RollbackTrans()
+                blnInTrans = False
                 WizardStep0.NextTo(WizardStep2)
                 WizardStep0.IsCancel = True
             End If
             ProgressBarCOA.Value = 0
             ProgressBarCOA.Visible = False
         Catch ex As Exception
+            If blnInTrans Then clsConnection.gf_RollbackTrans()
+            ProgressBarCOA.Value = 0
+            ProgressBarCOA.Visible = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 

@@ -197,6 +197,7 @@ Public Class W_ReversalNCI
     End Sub
 
     Private Sub WizardProgress_CloseFromNext(ByVal sender As Object, ByVal e As DrateTix.UI.Wizard.PageEventArgs) Handles WizardProgress.CloseFromNext
+        Dim blnInTrans As Boolean = False
 
         'Adjustment on subsidiary schedule
         Try
@@ -207,6 +208,7 @@ Public Class W_ReversalNCI
                 Exit Sub
             End If
             gf_BeginTrans()
+            blnInTrans = True
 
             Dim strReversalJournal As String = ""
             Dim strReverseBy As String = ""
@@ -252,6 +254,7 @@ Public Class W_ReversalNCI
             ' The commit happens before the audit record, so a failed audit insert leaves the
             ' saved journal in place.
             gf_CommitTrans()
+            blnInTrans = False
 
             WizardProgress.IsValidating = True
             ' The audit record and the journal output happen only when the result grid has rows.
@@ -284,7 +287,9 @@ Public Class W_ReversalNCI
                 End If
             End If
         Catch ex As Exception
-
+            If blnInTrans Then gf_RollbackTrans()
+            WizardProgress.IsValidating = False
+            gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
