@@ -954,6 +954,7 @@ Public Class clsTrxInvtranSetupBatch
                                 .Rows(index).Cells("Remark").Style.BackColor = Color.White
                                 '********************
                                 .Rows(index).Cells("DefaultNCI").Value = True
+                                gf_IntializeDGVDefaultNCIDetail(dgvDetail, index, cboPeriod.Text("Fin_Period_Code"))
                                 If sFormName = "Trx_InvtranAsso_Batch" Then
                                     .Rows(index).Cells("NCI").ReadOnly = False
                                     .Rows(index).Cells("NCI").Style.BackColor = Color.White
@@ -962,7 +963,6 @@ Public Class clsTrxInvtranSetupBatch
                                     .Rows(index).Cells("NCI").Style.BackColor = Color.Beige
                                 End If
                                 '********************
-                                gf_IntializeDGVDefaultNCIDetail(dgvDetail, index, cboPeriod.Text("Fin_Period_Code"))
 
                             End If
                         Next
