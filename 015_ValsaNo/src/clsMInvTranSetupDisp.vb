@@ -436,7 +436,7 @@ Public Class clsMInvTranSetupDisp
                                                               txtVariance)
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 

@@ -280,7 +280,7 @@ Partial Public Class clsMInvTranSetupMain
             Exit Function
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function
