@@ -832,8 +832,8 @@ Public Class clsTrxInvtranSetupBatch
 
     ''' <summary>
     ''' Loads a saved batch default into the header controls and the grid. With bIsValidatedData it
-    ''' only reports whether the batch exists and leaves the controls and grid untouched. Exceptions
-    ''' are swallowed.
+    ''' only reports whether the batch exists and leaves the controls and grid untouched. A failure
+    ''' is shown in a message.
     ''' </summary>
     Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry,
                                       ByRef cboBatch As DrateTix.FMerge_LookUp,
@@ -984,7 +984,7 @@ Public Class clsTrxInvtranSetupBatch
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 

@@ -790,6 +790,7 @@ Public Class clsTrxSOPLInvtAdjBatch : Inherits FMergeBusiness.clsData
                 Next
             End If
         Catch ex As Exception
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 #End Region

@@ -662,7 +662,7 @@ Terminate:
 
     ''' <summary>
     ''' Loads the batch named in cboBatch into the header controls and ticks the matching grid rows.
-    ''' In a reloaded batch, only the ticked rows stay visible. Exceptions are swallowed.
+    ''' In a reloaded batch, only the ticked rows stay visible. A failure is shown in a message.
     ''' </summary>
     Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry, ByRef cboBatch As DrateTix.FMerge_LookUp, _
         ByRef cboExclList As DrateTix.FMerge_LookUp, ByRef chkAll As System.Windows.Forms.CheckBox, ByRef txtAggregateCode As DrateTix.FMerge_TextBox, _
@@ -764,7 +764,7 @@ Terminate:
                 Next
             End If
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
