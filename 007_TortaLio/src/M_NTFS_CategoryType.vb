@@ -186,16 +186,20 @@ Public Class M_NTFS_CategoryType
             ' Row 0 is the first record, so Up does nothing there.
             If iCurRow > 0 Then
                 iPreRow = iCurRow - 1
+                Dim sPrevCode As String = sFinCategoryTypeCode
                 sFinCategoryTypeCode = dgvSummary.dgvData.Rows(iPreRow).Cells("Fin_Notes_CategoryType_Code").Value
 
                 'retrieve data on form
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinCategoryTypeCode = sPrevCode
+                    Exit Sub
+                End If
 
                 ' Reset after loading, since any text change sets the flag through
                 ' DataTextChanged.
                 mblnDirty = FMergeBusiness.clsData.Modified.No
-                ' The row index moves only after a successful load; an exception is reported and
-                ' leaves the position unchanged.
+                ' The row index moves only after a successful load; a failed load is reported by
+                ' gf_RetrieveRecord and leaves the code and position unchanged.
                 iCurRow -= 1
             End If
         Catch ex As Exception
@@ -210,10 +214,14 @@ Public Class M_NTFS_CategoryType
             ' The last row index is Count - 1, so Down stops at the final record.
             If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then
                 iNextRow = iCurRow + 1
+                Dim sPrevCode As String = sFinCategoryTypeCode
                 sFinCategoryTypeCode = dgvSummary.dgvData.Rows(iNextRow).Cells("Fin_Notes_CategoryType_Code").Value
 
                 'retrieve data on form
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinCategoryTypeCode = sPrevCode
+                    Exit Sub
+                End If
 
                 mblnDirty = FMergeBusiness.clsData.Modified.No
                 iCurRow += 1
@@ -251,9 +259,9 @@ Public Class M_NTFS_CategoryType
         mblnDirty = FMergeBusiness.clsData.Modified.No
     End Sub
 
-    Private Sub RetrieveFormData()
-        pclsMNotesCategoryType.gf_RetrieveRecord(sFinCategoryTypeCode, txtMainCategoryCode, txtDescription)
-    End Sub
+    Private Function RetrieveFormData() As Boolean
+        RetrieveFormData = pclsMNotesCategoryType.gf_RetrieveRecord(sFinCategoryTypeCode, txtMainCategoryCode, txtDescription)
+    End Function
 
     Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
         If tabInfomation.SelectedIndex = 0 Then

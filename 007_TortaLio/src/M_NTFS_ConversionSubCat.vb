@@ -604,16 +604,19 @@ Public Class M_NTFS_ConversionSubCat
                 '-------------------------------------------------------------------------------
                 '   Get the sFinSubCategoryCode.
                 '-------------------------------------------------------------------------------
+                Dim sPrevCode As String = Me.sFinSubCategoryCode
                 Me.sFinSubCategoryCode = CStr(Me.dgvSummary.dgvData.Rows(Me.iCurRow - 1).Cells("Fin_Notes_ConversionSubCat_Code").Value)
                 '-------------------------------------------------------------------------------
                 '   Call RetrieveFormData() we are Retrieving date for navigating up
                 '-------------------------------------------------------------------------------
-                Me.RetrieveFormData()
+                If Me.RetrieveFormData() = False Then
+                    Me.sFinSubCategoryCode = sPrevCode
+                    Exit Sub
+                End If
                 Me.mblnDirty = clsData.Modified.No
-                ' The index moves only after RetrieveFormData returns. If it throws, the catch
-                ' below leaves iCurRow where it was, but sFinSubCategoryCode already holds the
-                ' neighbour's key. For example, from iCurRow 3 this loads row 2 and leaves iCurRow
-                ' at 2.
+                ' The index moves only after the record has loaded. A failed load is reported by
+                ' gf_RetrieveRecord and keeps sFinSubCategoryCode and iCurRow as they were. For
+                ' example, from iCurRow 3 this loads row 2 and leaves iCurRow at 2.
                 Me.iCurRow = Me.iCurRow - 1
             End If
         Catch ex As Exception
@@ -636,14 +639,18 @@ Public Class M_NTFS_ConversionSubCat
                 '-------------------------------------------------------------------------------
                 '   Get the sFinSubCategoryCode.
                 '-------------------------------------------------------------------------------
+                Dim sPrevCode As String = Me.sFinSubCategoryCode
                 Me.sFinSubCategoryCode = CStr(Me.dgvSummary.dgvData.Rows(Me.iCurRow + 1).Cells("Fin_Notes_ConversionSubCat_Code").Value)
                 '-------------------------------------------------------------------------------
                 '   Call RetrieveFormData() we are Retrieving date for navigating Down
                 '-------------------------------------------------------------------------------
-                Me.RetrieveFormData()
+                If Me.RetrieveFormData() = False Then
+                    Me.sFinSubCategoryCode = sPrevCode
+                    Exit Sub
+                End If
                 Me.mblnDirty = clsData.Modified.No
-                ' As in NavigateUp, the index moves only after a successful retrieve. Exceptions
-                ' are reported, so a failed read just leaves the form as it was.
+                ' As in NavigateUp, the index moves only after a successful retrieve, and a failed
+                ' one keeps the key and the index as they were.
                 Me.iCurRow = Me.iCurRow + 1
             End If
         Catch ex As Exception
@@ -671,13 +678,13 @@ Public Class M_NTFS_ConversionSubCat
     ''' The caller must set sFinSubCategoryCode first and reset mblnDirty afterwards, because
     ''' filling the controls marks the form modified.
     ''' </summary>
-    Private Sub RetrieveFormData()
+    Private Function RetrieveFormData() As Boolean
         '-----------------------------------------------------------------------------------
         '   WorkOut Single Retrieve.
         '-----------------------------------------------------------------------------------                
-        Me.pclsMNTFSConversionSubCat.gf_RetrieveRecord(Me.sFinSubCategoryCode, Me.cboNTFSConversion, Me.cboMainCategory, Me.cboSubCategory, Me.txtSubCategoryCode, Me.txtDescription)
+        RetrieveFormData = Me.pclsMNTFSConversionSubCat.gf_RetrieveRecord(Me.sFinSubCategoryCode, Me.cboNTFSConversion, Me.cboMainCategory, Me.cboSubCategory, Me.txtSubCategoryCode, Me.txtDescription)
         Me.cboNTFSConversion.Focus()
-    End Sub
+    End Function
 
     Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
         '-------------------------------------------------------------------------------

@@ -333,7 +333,10 @@ Public Class M_NTFS_ConversionSubTranx
         Try
             If iCurRow > 0 Then
                 sFinSubCategoryCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_Notes_ConversionSubCat_Code").Value
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinSubCategoryCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = clsData.Modified.No
                 iCurRow = iCurRow - 1
             End If
@@ -350,7 +353,10 @@ Public Class M_NTFS_ConversionSubTranx
         Try
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinSubCategoryCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_Notes_ConversionSubCat_Code").Value
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinSubCategoryCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = clsData.Modified.No
                 iCurRow = iCurRow + 1
             End If
@@ -375,11 +381,11 @@ Public Class M_NTFS_ConversionSubTranx
 #End Region
 
 #Region "Retrieve Form Data"
-    Private Sub RetrieveFormData()
+    Private Function RetrieveFormData() As Boolean
 
-        Call pclsMNTFSConversionSubTranx.gf_RetrieveRecord(sFinSubCategoryCode, cboNTFSConversion, cboMainCategory, cboSubCategory, txtSubCategoryCode, txtDescription)
+        RetrieveFormData = pclsMNTFSConversionSubTranx.gf_RetrieveRecord(sFinSubCategoryCode, cboNTFSConversion, cboMainCategory, cboSubCategory, txtSubCategoryCode, txtDescription)
         cboNTFSConversion.Focus()
-    End Sub
+    End Function
 
 #End Region
 

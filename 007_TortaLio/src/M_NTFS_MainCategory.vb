@@ -226,12 +226,16 @@ Public Class M_NTFS_MainCategory
 
     Private Sub NavigateUp()
         Try
-            ' iCurRow is updated only after the retrieval succeeds. An exception leaves it
-            ' pointing at the previous row.
+            ' iCurRow is updated only after the retrieval succeeds. A failed retrieval leaves it
+            ' and the code pointing at the previous row.
             If iCurRow > 0 Then
+                Dim sPrevCode As String = sFinMainCategoryCode
                 sFinMainCategoryCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_Notes_MainCategory_Code").Value
 
-                Me.RetrieveFormData()
+                If Me.RetrieveFormData() = False Then
+                    sFinMainCategoryCode = sPrevCode
+                    Exit Sub
+                End If
 
                 mblnDirty = False
                 iCurRow = iCurRow - 1
@@ -245,9 +249,13 @@ Public Class M_NTFS_MainCategory
         Try
             ' Last valid index is Count - 1. With 5 rows, moving down stops once iCurRow is 4.
             If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then
+                Dim sPrevCode As String = sFinMainCategoryCode
                 sFinMainCategoryCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_Notes_MainCategory_Code").Value
 
-                Me.RetrieveFormData()
+                If Me.RetrieveFormData() = False Then
+                    sFinMainCategoryCode = sPrevCode
+                    Exit Sub
+                End If
 
                 mblnDirty = False
                 iCurRow = iCurRow + 1
@@ -291,8 +299,8 @@ Public Class M_NTFS_MainCategory
         End If
     End Sub
 
-    Private Sub RetrieveFormData()
-        pclsMNotesMainCategory.gf_RetrieveRecord(sFinMainCategoryCode, Me.txtMainCategoryCode, Me.txtDescription, _
+    Private Function RetrieveFormData() As Boolean
+        RetrieveFormData = pclsMNotesMainCategory.gf_RetrieveRecord(sFinMainCategoryCode, Me.txtMainCategoryCode, Me.txtDescription, _
                                                  Me.chkEdit, Me.txtAlternateText, Me.cboType, Me.chkHideRptColumn)
 
         ' The stored Edit flag decides whether the retrieved alternate text can be edited.
@@ -302,7 +310,7 @@ Public Class M_NTFS_MainCategory
             txtAlternateText.ReadOnly = False
             txtAlternateText.Enabled = True
         End If
-    End Sub
+    End Function
 
     Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
 

@@ -173,9 +173,12 @@ Public Class M_NTFS_Section
         Try
             If iCurRow > 0 Then
                 sFinNotesSectionCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_Notes_Section_Code").Value
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinNotesSectionCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = Modified.No
-                ' The index changes only after the record loads. If loading throws, the error
+                ' The index changes only after the record loads. If loading fails, the error
                 ' is shown, the previous code is kept and iCurRow stays put.
                 iCurRow = (iCurRow - 1)
             End If
@@ -191,7 +194,10 @@ Public Class M_NTFS_Section
             ' Moves only while a next row exists, e.g. with 5 rows iCurRow must be below 4.
             If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then
                 sFinNotesSectionCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_Notes_Section_Code").Value
-                Call RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinNotesSectionCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = Modified.No
                 iCurRow = (iCurRow + 1)
             End If
@@ -234,12 +240,12 @@ Public Class M_NTFS_Section
 #Region "Subs and Functions"
 
 
-    Private Sub RetrieveFormData()
+    Private Function RetrieveFormData() As Boolean
         With pclsMNotesSection
-            .gf_RetrieveRecord(sFinNotesSectionCode, Me.txtMainCategoryCode, Me.txtDescription)
+            RetrieveFormData = .gf_RetrieveRecord(sFinNotesSectionCode, Me.txtMainCategoryCode, Me.txtDescription)
         End With
 
-    End Sub
+    End Function
 
     Private Sub TabInfomation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
         If Me.tabInfomation.SelectedIndex = 0 Then 'Summary

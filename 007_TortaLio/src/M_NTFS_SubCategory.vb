@@ -327,9 +327,12 @@ Public Class M_NTFS_SubCategory
             ' Stops at the first row. Row -1 is never read.
             If iCurRow > 0 Then
                 sFinSubCategoryCode = dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_Notes_SubCategory_Code").Value
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinSubCategoryCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = FMergeBusiness.clsData.Modified.None
-                ' The index moves only after the retrieval. If retrieval throws, the form stays on
+                ' The index moves only after the retrieval. If retrieval fails, the form stays on
                 ' the current row.
                 iCurRow = iCurRow - 1
             End If
@@ -347,7 +350,10 @@ Public Class M_NTFS_SubCategory
             ' Stops at the last row. Rows.Count - 1 is the highest valid index.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinSubCategoryCode = dgvSummary.dgvData.Rows(iCurRow + 1).Cells("Fin_Notes_SubCategory_Code").Value
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinSubCategoryCode = sPrevCode
+                    Exit Sub
+                End If
                 mblnDirty = FMergeBusiness.clsData.Modified.None
                 iCurRow = iCurRow + 1
             End If
@@ -384,10 +390,10 @@ Public Class M_NTFS_SubCategory
         End If
     End Sub
 
-    Private Sub RetrieveFormData()
+    Private Function RetrieveFormData() As Boolean
         '-- To retrieve the information that is from the database based on code key
         With pclsMNotesSubCategory
-            .gf_RetrieveRecord(sFinSubCategoryCode, txtSubCategoryCode, txtDescription, chkEdit, txtAlternateText, cboMainCategory, chkHideRptColumn)
+            RetrieveFormData = .gf_RetrieveRecord(sFinSubCategoryCode, txtSubCategoryCode, txtDescription, chkEdit, txtAlternateText, cboMainCategory, chkHideRptColumn)
             txtSubCategoryCode.Focus()
 
             ' With Edit unchecked the loaded alternate text is locked. With Edit checked it is
@@ -399,7 +405,7 @@ Public Class M_NTFS_SubCategory
                 txtAlternateText.Enabled = True
             End If
         End With
-    End Sub
+    End Function
 
     Private Sub TabInfomation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabInfomation.Click
         ' Index 0 is the Summary tab. Selecting it discards the details without a prompt and
