@@ -190,6 +190,7 @@ Public Class M_AdditionalSegmentDescription
     End Sub
 
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinSegmentInfoTranDescCode
         Try
             ' Stops at the first row. With 5 rows and iCurRow 0, Up does nothing.
             If iCurRow > 0 Then
@@ -202,11 +203,13 @@ Public Class M_AdditionalSegmentDescription
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            sFinSegmentInfoTranDescCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinSegmentInfoTranDescCode
         Try
             ' Stops at the last row. With 5 rows and iCurRow 4, Down does nothing.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
@@ -216,6 +219,7 @@ Public Class M_AdditionalSegmentDescription
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            sFinSegmentInfoTranDescCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub

@@ -184,6 +184,7 @@ Public Class M_AdditionalSegmetHeader
         End With
     End Sub
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinSegmentInfoHeaderCode
         Try
             ' Does nothing on the first row. iCurRow changes only after the load, so an exception
             ' leaves it in place.
@@ -195,10 +196,12 @@ Public Class M_AdditionalSegmetHeader
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            sFinSegmentInfoHeaderCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinSegmentInfoHeaderCode
         Try
             ' The last index is Rows.Count - 1. With 5 rows, moving down works from rows 0 to 3.
             If iCurRow < (dgvSummary.dgvData.Rows.Count - 1) Then
@@ -208,6 +211,7 @@ Public Class M_AdditionalSegmetHeader
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            sFinSegmentInfoHeaderCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub

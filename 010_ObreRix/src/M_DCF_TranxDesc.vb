@@ -189,21 +189,24 @@ Public Class M_DCF_TranxDesc
     End Sub
 
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinCode
         Try
             If iCurRow > 0 Then
                 sFinCode = Me.dgvSummary.dgvData.Rows(iCurRow - 1).Cells("Fin_DCF_TranxDesc_Code").Value
                 RetrieveFormData()
                 mblnDirty = clsData.Modified.No
-                ' iCurRow moves only after the lookup succeeds. An exception from the grid is
-                ' reported and leaves the position unchanged.
+                ' iCurRow moves only after the lookup succeeds. An exception is reported and leaves
+                ' the code and the position unchanged.
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            sFinCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinCode
         Try
             ' The last row is Rows.Count - 1, so there is nothing below it to move to.
             If iCurRow < Me.dgvSummary.dgvData.Rows.Count - 1 Then
@@ -213,6 +216,7 @@ Public Class M_DCF_TranxDesc
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            sFinCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub

@@ -147,6 +147,7 @@ Public Class M_MainCategory
     End Sub
 
     Private Sub NavigateUp()
+        Dim sPrevCode As String = sFinMainCategoryCode
         Try
             ' On the first row this does nothing.
             If iCurRow > 0 Then
@@ -156,16 +157,17 @@ Public Class M_MainCategory
                 ' the flag is reset after loading.
                 mblnDirty = FMergeBusiness.clsData.Modified.NotModify
                 ' iCurRow moves only after the load succeeds. Any exception is reported and
-                ' leaves the position unchanged, but sFinMainCategoryCode may already hold the new
-                ' code.
+                ' leaves the position and sFinMainCategoryCode unchanged.
                 iCurRow = iCurRow - 1
             End If
         Catch ex As Exception
+            sFinMainCategoryCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub
 
     Private Sub NavigateDown()
+        Dim sPrevCode As String = sFinMainCategoryCode
         Try
             ' On the last row, or with an empty grid (Count - 1 = -1), this does nothing.
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
@@ -175,6 +177,7 @@ Public Class M_MainCategory
                 iCurRow = iCurRow + 1
             End If
         Catch ex As Exception
+            sFinMainCategoryCode = sPrevCode
             gclsError.gf_ErrorHandler(ex)
         End Try
     End Sub

@@ -50,4 +50,28 @@ Public Class MaintenanceScreenTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Up to a record that cannot be loaded (no database here) keeps the code and row of the record
+    ''' shown, so a later save does not write the shown data over the other record.
+    ''' </summary>
+    <Theory>
+    <InlineData(GetType(M_DCF_TranxDesc), "Fin_DCF_TranxDesc_Code", "sFinCode")>
+    <InlineData(GetType(M_MainCategory), "Fin_MainCategoryCode", "sFinMainCategoryCode")>
+    Public Sub Up_RecordFailsToLoad_KeepsShownRecord(tForm As Type, sColumn As String, sKey As String)
+        Dim fAny As Reflection.BindingFlags = Flags Or Reflection.BindingFlags.Public
+        Using New MessageBoxCloser
+            Using frm As DrateTix.bsForm = CType(Activator.CreateInstance(tForm), DrateTix.bsForm)
+                frm.dgvSummary.dgvData.Columns.Add(sColumn, "Code")
+                frm.dgvSummary.dgvData.Columns.Add("Period", "Period")
+                frm.dgvSummary.dgvData.Rows.Add("1", "1")
+                frm.dgvSummary.dgvData.Rows.Add("2", "2")
+                tForm.GetField("iCurRow", fAny).SetValue(frm, 1)
+                tForm.GetField(sKey, fAny).SetValue(frm, "2")
+                tForm.GetMethod("NavigateUp", fAny).Invoke(frm, Nothing)
+                Assert.Equal("2", tForm.GetField(sKey, fAny).GetValue(frm))
+                Assert.Equal(1, tForm.GetField("iCurRow", fAny).GetValue(frm))
+            End Using
+        End Using
+    End Sub
+
 End Class
