@@ -6,7 +6,7 @@ Partial Public Class Trx_CashFlowStatement
     Inherits bsForm
 
 #Region " RetrieveFormData - Read Data from record and output to form "
-    Public Sub RetrieveFormData()
+    Public Function RetrieveFormData() As Boolean
         Dim bEditCFForexDifference As Boolean
         Dim dNetCashFlowForex As Double
         Dim RecordFound As Boolean
@@ -26,6 +26,7 @@ Partial Public Class Trx_CashFlowStatement
                 RecordFound = .gf_RetrieveRecord(sFinCode, dgvSummary, cboGroup, cboEntity, cboPeriod, cboMainCat, cboSubCat, dgvCashFlowMovement, dgvTransferInOut, dgvNonCashIncome, cboCashFlowHeader,
                               cboTransactionDesc, txtAmount, txtTBBegin, txtTBEndPeriod, txtJournalEntries, txtJournalEntriesEnd, txtPreAcqBegin, txtDisposal, txtTotalBegin, txtTotalEnd,
                               txtDisposalBegin, txtEndPreAcq, txtVariance, sPeriod, lblPeriod, txtTBForex, txtCashFlowForex, txtForexTotal, dgvMIAcqDisp, bEditCFForexDifference, dNetCashFlowForex, chkEditCFForexDifference, txtCashFlowSubGroupForex)
+                RetrieveFormData = RecordFound
                 If RecordFound = True Then
                     ' Set the checkbox before the forex text below, so the forex TextChanged
                     ' handler recomputes only when manual editing is on.
@@ -80,7 +81,7 @@ Partial Public Class Trx_CashFlowStatement
             If SplashFrom IsNot Nothing Then SplashFrom.LoadingCircle1.Active = False
             gclsError.gf_ErrorHandler(ex, True)
         End Try
-    End Sub
+    End Function
 #End Region
 
 

@@ -122,7 +122,7 @@ Partial Public Class Trx_CashFlowStatement
 #End Region
 
     ''' <summary>
-    ''' Moves to the previous summary row; at row 0 nothing happens. If retrieval throws, the error
+    ''' Moves to the previous summary row; at row 0 nothing happens. If retrieval fails, the error
     ''' is reported and sFinCode, sPeriod and iCurRow keep the current row's values.
     ''' </summary>
     Private Sub NavigateUp()
@@ -133,7 +133,11 @@ Partial Public Class Trx_CashFlowStatement
                 ' Summary cell 0 holds the record code and cell 1 holds its period.
                 sFinCode = CStr(dgvSummary.dgvData.Rows(iCurRow - 1).Cells(0).Value)
                 sPeriod = CStr(dgvSummary.dgvData.Rows(iCurRow - 1).Cells(1).Value)
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinCode = sOldFinCode
+                    sPeriod = sOldPeriod
+                    Exit Sub
+                End If
                 mblnDirty = FMergeBusiness.clsData.Modified.No
                 iCurRow -= 1
             End If
@@ -152,7 +156,11 @@ Partial Public Class Trx_CashFlowStatement
             If iCurRow < dgvSummary.dgvData.Rows.Count - 1 Then
                 sFinCode = CStr(dgvSummary.dgvData.Rows(iCurRow + 1).Cells(0).Value)
                 sPeriod = CStr(dgvSummary.dgvData.Rows(iCurRow + 1).Cells(1).Value)
-                RetrieveFormData()
+                If RetrieveFormData() = False Then
+                    sFinCode = sOldFinCode
+                    sPeriod = sOldPeriod
+                    Exit Sub
+                End If
                 mblnDirty = FMergeBusiness.clsData.Modified.No
                 iCurRow += 1
             End If

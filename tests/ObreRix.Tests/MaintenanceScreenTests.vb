@@ -57,6 +57,7 @@ Public Class MaintenanceScreenTests
     <Theory>
     <InlineData(GetType(M_DCF_TranxDesc), "Fin_DCF_TranxDesc_Code", "sFinCode")>
     <InlineData(GetType(M_MainCategory), "Fin_MainCategoryCode", "sFinMainCategoryCode")>
+    <InlineData(GetType(Trx_CashFlowStatement), "Fin_CashFlowCode", "sFinCode")>
     Public Sub Up_RecordFailsToLoad_KeepsShownRecord(tForm As Type, sColumn As String, sKey As String)
         Dim fAny As Reflection.BindingFlags = Flags Or Reflection.BindingFlags.Public
         Using New MessageBoxCloser
