@@ -8,9 +8,9 @@ Partial Class Trx_GoodwillScheduleMain
     ''' <summary>
     ''' Fills the ByRef outputs for the schedule type in cboType. Each case sets only its own
     ''' outputs, and any output a case does not touch keeps the caller's value. An exception ends
-    ''' the fill silently, so outputs set before the failing line stay set.
+    ''' the fill with its message and returns False, so the caller does not save.
     ''' </summary>
-    Private Sub ps_SaveDetail(ByRef numPerentageShareHolding As Double, ByRef numPercentageInv As Double, ByRef iGoodwillCOACode As Integer, ByRef numGoodwillAmt As Double, ByRef numGoodwillForexAmt As Double, ByRef numCostOfInvestment As Decimal, ByRef numControllingStakePremium As Double, ByRef sFinExtraNCICode As String, ByRef numNCIAmtOne As Double, ByRef numNCIAmtTwo As Double, ByRef sFinExtraGoodwillCode As String, ByRef numExtraGoodwillAmt As Double, ByRef numShareHeldDisposal As Double, ByRef numTotalShareDisposal As Double, ByRef numShareAvailable As Double, ByRef numDisposalProceed As Double, ByRef numGainLossDisposal As Decimal, ByRef numWrittenOff As Double, ByRef numGoodwillReserve As Double, ByRef sFinWriteOffCode As String, ByRef sFinReserveCode As String, ByRef sFinOtherGoodwill As String, ByRef numGoodwillOther As Double, ByRef sFinWriteOffOCISub As String, ByRef numWrittenOffTax As Double, ByRef sFinReserveOCISub As String, ByRef numGoodwillReserveTax As Double, ByRef sFinOtherGoodwillOCISub As String, ByRef numGoodwillOtherTax As Double, ByRef numGoodwillAmortised As Double)
+    Private Function ps_SaveDetail(ByRef numPerentageShareHolding As Double, ByRef numPercentageInv As Double, ByRef iGoodwillCOACode As Integer, ByRef numGoodwillAmt As Double, ByRef numGoodwillForexAmt As Double, ByRef numCostOfInvestment As Decimal, ByRef numControllingStakePremium As Double, ByRef sFinExtraNCICode As String, ByRef numNCIAmtOne As Double, ByRef numNCIAmtTwo As Double, ByRef sFinExtraGoodwillCode As String, ByRef numExtraGoodwillAmt As Double, ByRef numShareHeldDisposal As Double, ByRef numTotalShareDisposal As Double, ByRef numShareAvailable As Double, ByRef numDisposalProceed As Double, ByRef numGainLossDisposal As Decimal, ByRef numWrittenOff As Double, ByRef numGoodwillReserve As Double, ByRef sFinWriteOffCode As String, ByRef sFinReserveCode As String, ByRef sFinOtherGoodwill As String, ByRef numGoodwillOther As Double, ByRef sFinWriteOffOCISub As String, ByRef numWrittenOffTax As Double, ByRef sFinReserveOCISub As String, ByRef numGoodwillReserveTax As Double, ByRef sFinOtherGoodwillOCISub As String, ByRef numGoodwillOtherTax As Double, ByRef numGoodwillAmortised As Double) As Boolean
         Dim sType As String
         Dim iIndex As Integer
         Try
@@ -138,12 +138,13 @@ Partial Class Trx_GoodwillScheduleMain
                     numGoodwillOtherTax = IsDBNumberNull(numOtherGoodwillTax.Text)
 
             End Select
+            Return True
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
-    End Sub
+    End Function
 
     Private Sub tlbBsForm_ToolBarbtnClose_Click() Handles tlbBsForm.ToolBarbtnClose_Click
         ' Setting iClickTime to 1 makes tabpDetails_Leave skip its own save prompt while this

@@ -104,11 +104,11 @@ Partial Public Class Trx_GoodwillScheduleMain
 
         ' ps_SaveDetail receives these values by position, so the argument order must match its
         ' parameter list exactly.
-        ps_SaveDetail(dblShareCapitalBeginingCL, dblShareCapitalBeginingMI, intShareCapitalBeginingBS, dblShareCapitalBeginingAR, dblShareCapitalBeginingJV, decSharepercentagePurchaseCL, _
+        If Not ps_SaveDetail(dblShareCapitalBeginingCL, dblShareCapitalBeginingMI, intShareCapitalBeginingBS, dblShareCapitalBeginingAR, dblShareCapitalBeginingJV, decSharepercentagePurchaseCL, _
                       dblShareCapitalPurchaseCL, strShareCapitalPurchasedMI, dblShareCapitalPurchaseJV, dblShareCapitalPurchaseMI, strShareCapitalPurchaseBs, dblShareCapitalPurchaseAR, _
                       dblShareCapitalDisposalBsAR, dblShareCapitalDisposalBsJV, dblShareCapitalDisposalMI, dblShareCapitalDisposalCL, decSharepercentageDisposalCL, _
                       dblRetainedCL, dblRetainedMI, strRetainedBs, strRetainedMI, strShareCapitalDisposalBS, dblOtherReserveCL, strShareCapitalDisposalMI, dblOtherReserveMI, strOtherReserveMI, _
-                      dblReserveOCIGross, strOtherReserveNonControlling, dblReserveOCINetOfTax, dblOtherGoodwillAtt)
+                      dblReserveOCIGross, strOtherReserveNonControlling, dblReserveOCINetOfTax, dblOtherGoodwillAtt) Then Exit Sub
 
         ' The form is cleared only when this returns True. On failure every entry stays in place
         ' for correction. Variables not handed to ps_SaveDetail still hold their initial values
