@@ -228,7 +228,7 @@ Public Class clsWComputationAcquisitionReserve
             Return True
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 

@@ -102,7 +102,7 @@ Public Class clsWComputationForexExchangeReserve
 
     ''' <summary>
     ''' numPercentage and the grid are ByRef outputs; the caller sees the holding ratio and the
-    ''' rebuilt journal. Any exception is caught and dropped, so the grid keeps whatever lines were
+    ''' rebuilt journal. Any exception is caught and shown, and the grid keeps whatever lines were
     ''' added before the failure and the totals are not refreshed.
     ''' </summary>
     Public Function gf_Generate_Journal(ByRef dgResult As DrateTix.FMerge_DataGridViewEntry, ByRef dgPreAcquisition As DrateTix.FMerge_DataGridViewEntry, ByRef dgAdditional As DrateTix.FMerge_DataGridViewEntry, ByRef numAdditionalTotalShareIssue As DrateTix.FMerge_NumberBox, ByRef numAdditionalTotalSharePurchase As DrateTix.FMerge_NumberBox, ByRef numDebit As DrateTix.FMerge_TextBox, ByRef numCredit As DrateTix.FMerge_TextBox, ByRef numPercentage As Double, ByRef sFormText As String, ByRef cboPeriod As DrateTix.FMerge_LookUp, ByRef cboEntity As DrateTix.FMerge_LookUp) As Boolean
@@ -410,7 +410,7 @@ Public Class clsWComputationForexExchangeReserve
                     iColumns1 = dgResult.Rows(dgResult.RowCount - 1)
 
                     ' Assumes the account lookup returns at least one row; an empty result raises
-                    ' an exception, which the Catch drops.
+                    ' an exception, which the Catch shows.
                     iColumns1.Cells(0).Value = dsPreAcq.Tables(0).Rows(0).Item("COA_Code")
                     iColumns1.Cells(1).Value = dsPreAcq.Tables(0).Rows(0).Item("Description")
 
@@ -591,7 +591,7 @@ Public Class clsWComputationForexExchangeReserve
             numDebit.Text = clsExtended.FormatNumber(numDebit.Text, False)
             numCredit.Text = clsExtended.FormatNumber(numCredit.Text, False)
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
     End Function

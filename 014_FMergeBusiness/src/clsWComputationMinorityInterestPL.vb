@@ -321,7 +321,7 @@ Public Class clsWComputationMinorityInterestPL
 
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 

@@ -208,7 +208,7 @@ Public Class clsWMinorityInterestForexExchangeReserve
             Return True
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 #End Region

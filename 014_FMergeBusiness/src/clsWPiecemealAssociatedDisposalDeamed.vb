@@ -11,7 +11,7 @@ Public Class clsWPiecemealAssociatedDisposalDeamed
 
     ''' <summary>
     ''' Clears dgResult and refills it with up to four rows, then updates the proceeds, cost and
-    ''' gain boxes. Any exception ends the work where it was reached, with no message.
+    ''' gain boxes. Any exception ends the work where it was reached and shows its message.
     ''' </summary>
     Public Function gf_Generate_Journal(ByRef dgAcquisitionII As DrateTix.FMerge_DataGridViewEntry, _
                                  ByRef dgJournalII As DrateTix.FMerge_DataGridViewEntry, _
@@ -47,7 +47,7 @@ Public Class clsWPiecemealAssociatedDisposalDeamed
             numPercentage = 1
 
             ' The text is converted implicitly, so non-numeric input raises an error that the
-            ' Catch below absorbs.
+            ' Catch below shows.
             ddisposecost = numShareDisp.Text
             dpriorCost = numNoofshareP.Text
 
@@ -250,7 +250,7 @@ Public Class clsWPiecemealAssociatedDisposalDeamed
 
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
 
 

@@ -3,7 +3,7 @@ Imports DrateTix
 ''' <summary>
 ''' The reversal journal schedule totals its result grid row by row and reports each journal line
 ''' once, and the piecemeal disposal of a minority interest takes every disposal line into its
-''' journal.
+''' journal. A journal that cannot be built says so.
 ''' </summary>
 Public Class JournalGenerationTests
 
@@ -69,6 +69,13 @@ Public Class JournalGenerationTests
         Assert.Equal(3, dgResult.Rows.Count)
         Assert.Equal(60.0, CDbl(txtDebit.Text))
         Assert.Equal(60.0, CDbl(txtCredit.Text))
+    End Sub
+
+    <Fact>
+    Public Sub AcquisitionReserveJournalWithABlankShareCountSaysItFailed()
+        Dim numIssue As New FMerge_NumberBox With {.Text = "1000"}, numBlank As New FMerge_NumberBox
+        Assert.True(ShowsAMessage(Sub() Call New clsWComputationAcquisitionReserve().gf_Generate_Journal(NewGrid({}), NewGrid({}), NewGrid({}), numBlank, numIssue, New FMerge_NumberBox With {.Text = "300"}, _
+                                                                                                   New FMerge_NumberBox With {.Text = "1"}, New FMerge_TextBox, New FMerge_TextBox, 0, 0)))
     End Sub
 
 End Class
