@@ -255,7 +255,7 @@ Partial Public Class clsWDisposalGainLoss
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 End Class

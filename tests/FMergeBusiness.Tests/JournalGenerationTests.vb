@@ -78,4 +78,12 @@ Public Class JournalGenerationTests
                                                                                                    New FMerge_NumberBox With {.Text = "1"}, New FMerge_TextBox, New FMerge_TextBox, 0, 0)))
     End Sub
 
+    <Fact>
+    Public Sub DisposalJournalEntryThatCannotBeBuiltSaysItFailed()
+        ' No other-income account chosen: the account of a result line cannot be compared with it.
+        Dim dgResult As FMerge_DataGridViewEntry = NewGrid({"Fin_COA_Code", "Description", "Debit", "Credit"}, New Object() {"1100", "Cash", 100, 0})
+        dgResult.Rows(0).Cells("Fin_COA_Code").Tag = 11
+        Assert.True(ShowsAMessage(Sub() Call New clsWDisposalGainLoss().gf_initializeJEResult(NewGrid({}), dgResult, New FMerge_LookUp)))
+    End Sub
+
 End Class
