@@ -832,8 +832,8 @@ Public Class clsTrxInvtranSetupBatch
 
     ''' <summary>
     ''' Loads a saved batch default into the header controls and the grid. With bIsValidatedData it
-    ''' only reports whether the batch exists and leaves the controls and grid untouched. Exceptions
-    ''' are swallowed.
+    ''' only reports whether the batch exists and leaves the controls and grid untouched. A failure
+    ''' is shown in a message.
     ''' </summary>
     Public Overloads Function gf_RetrieveRecord(ByRef dgvDetail As DrateTix.FMerge_DataGridViewEntry,
                                       ByRef cboBatch As DrateTix.FMerge_LookUp,
@@ -954,6 +954,7 @@ Public Class clsTrxInvtranSetupBatch
                                 .Rows(index).Cells("Remark").Style.BackColor = Color.White
                                 '********************
                                 .Rows(index).Cells("DefaultNCI").Value = True
+                                gf_IntializeDGVDefaultNCIDetail(dgvDetail, index, cboPeriod.Text("Fin_Period_Code"))
                                 If sFormName = "Trx_InvtranAsso_Batch" Then
                                     .Rows(index).Cells("NCI").ReadOnly = False
                                     .Rows(index).Cells("NCI").Style.BackColor = Color.White
@@ -962,7 +963,6 @@ Public Class clsTrxInvtranSetupBatch
                                     .Rows(index).Cells("NCI").Style.BackColor = Color.Beige
                                 End If
                                 '********************
-                                gf_IntializeDGVDefaultNCIDetail(dgvDetail, index, cboPeriod.Text("Fin_Period_Code"))
 
                             End If
                         Next
@@ -984,7 +984,7 @@ Public Class clsTrxInvtranSetupBatch
             End If
 
         Catch ex As Exception
-
+            gclsError.gf_ErrorHandler(ex, True)
         End Try
     End Function
 
