@@ -74,8 +74,11 @@ Public Class JournalGenerationTests
     <Fact>
     Public Sub AcquisitionReserveJournalWithABlankShareCountSaysItFailed()
         Dim numIssue As New FMerge_NumberBox With {.Text = "1000"}, numBlank As New FMerge_NumberBox
-        Assert.True(ShowsAMessage(Sub() Call New clsWComputationAcquisitionReserve().gf_Generate_Journal(NewGrid({}), NewGrid({}), NewGrid({}), numBlank, numIssue, New FMerge_NumberBox With {.Text = "300"}, _
-                                                                                                   New FMerge_NumberBox With {.Text = "1"}, New FMerge_TextBox, New FMerge_TextBox, 0, 0)))
+        Using closer As New MessageBoxCloser
+            Call New clsWComputationAcquisitionReserve().gf_Generate_Journal(NewGrid({}), NewGrid({}), NewGrid({}), numBlank, numIssue, New FMerge_NumberBox With {.Text = "300"}, _
+                                                                            New FMerge_NumberBox With {.Text = "1"}, New FMerge_TextBox, New FMerge_TextBox, 0, 0)
+            Assert.True(closer.Shown)
+        End Using
     End Sub
 
     <Fact>
@@ -83,7 +86,10 @@ Public Class JournalGenerationTests
         ' No other-income account chosen: the account of a result line cannot be compared with it.
         Dim dgResult As FMerge_DataGridViewEntry = NewGrid({"Fin_COA_Code", "Description", "Debit", "Credit"}, New Object() {"1100", "Cash", 100, 0})
         dgResult.Rows(0).Cells("Fin_COA_Code").Tag = 11
-        Assert.True(ShowsAMessage(Sub() Call New clsWDisposalGainLoss().gf_initializeJEResult(NewGrid({}), dgResult, New FMerge_LookUp)))
+        Using closer As New MessageBoxCloser
+            Call New clsWDisposalGainLoss().gf_initializeJEResult(NewGrid({}), dgResult, New FMerge_LookUp)
+            Assert.True(closer.Shown)
+        End Using
     End Sub
 
 End Class

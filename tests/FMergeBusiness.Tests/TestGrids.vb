@@ -29,20 +29,4 @@ Friend Module TestGrids
         Return cbo
     End Function
 
-    ''' <summary>Whether the action shows a message box; each one is closed as it opens.</summary>
-    Friend Function ShowsAMessage(ByVal act As Action) As Boolean
-        Dim blnShown As Boolean
-        Using tmrClose As New Timer With {.Interval = 100}
-            AddHandler tmrClose.Tick, Sub()
-                                          For Each frm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = "MessageBoxForm").ToList()
-                                              blnShown = True
-                                              frm.Close()
-                                          Next
-                                      End Sub
-            tmrClose.Start()
-            act()
-        End Using
-        Return blnShown
-    End Function
-
 End Module

@@ -10,7 +10,7 @@ Public Class CompanyAndEntitySetupTests
 
     <Fact>
     Public Sub CreatingACompanyFillsTheTemplateTablesItsStepsRead()
-        Using frm As New FmergeWizard.W_NewCompany, closer As New SetupMessageBoxCloser
+        Using frm As New FmergeWizard.W_NewCompany, closer As New MessageBoxCloser
             frm.Show()
             Dim tp As Type = GetType(FmergeWizard.W_NewCompany)
             ' Without a database the first step, creating the group, fails after the template is read.
@@ -53,7 +53,7 @@ Public Class CompanyAndEntitySetupTests
 
     <Fact>
     Public Sub OpeningTheEntityWizardSetsUpItsGroupAndCurrencyLookups()
-        Using frm As New FmergeWizard.W_SetupEntity, closer As New SetupMessageBoxCloser
+        Using frm As New FmergeWizard.W_SetupEntity, closer As New MessageBoxCloser
             ' Without a database the loader stops at its first query, after the lookups are set up.
             frm.Show()
             Dim tp As Type = GetType(FmergeWizard.W_SetupEntity)
@@ -68,27 +68,4 @@ Public Class CompanyAndEntitySetupTests
         End Using
     End Sub
 
-End Class
-
-''' <summary>
-''' Presses OK on the message boxes the wizards show where there is no database.
-''' </summary>
-Friend Class SetupMessageBoxCloser
-    Implements IDisposable
-
-    Private WithEvents tmrClose As New Timer With {.Interval = 100}
-
-    Public Sub New()
-        tmrClose.Start()
-    End Sub
-
-    Private Sub tmrClose_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrClose.Tick
-        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If frm.GetType.Name = "MessageBoxForm" Then frm.Close()
-        Next
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        tmrClose.Dispose()
-    End Sub
 End Class

@@ -47,7 +47,7 @@ Public Class OCIResultTests
         dgvDetail.Rows.Add(True, "Associate A", "Holding B", DBNull.Value)
         Dim cboBatch As New FMerge_LookUp With {.Text = "Batch 1"}
 
-        Using New SetupMessageBoxCloser
+        Using New MessageBoxCloser
             Assert.False(New clsWProcessAssociate().gf_Validate(New ErrorProvider, dgvDetail, cboBatch, New FMerge_TextBox))
         End Using
     End Sub

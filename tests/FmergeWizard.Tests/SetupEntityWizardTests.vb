@@ -8,7 +8,7 @@ Public Class SetupEntityWizardTests
 
     <Fact>
     Public Sub GroupNextSkipsTheGroupNamePageUnlessTheEntityIsAGroup()
-        Using frm As New FmergeWizard.W_SetupEntity, closer As New SetupMessageBoxCloser
+        Using frm As New FmergeWizard.W_SetupEntity, closer As New MessageBoxCloser
             frm.Show()
             Dim tp As Type = GetType(FmergeWizard.W_SetupEntity)
             Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic

@@ -10,7 +10,7 @@ Public Class WizardPageCheckTests
     <Fact>
     Public Sub ShareIssuePageMovesOnOnceARefusedTotalIsCorrected()
         For Each tp As Type In {GetType(FmergeWizard.W_AssociatedGoodwill), GetType(FmergeWizard.W_ComputationMIExchangeReservePMAcqTB)}
-            Using frm As Form = CType(Activator.CreateInstance(tp), Form), closer As New SetupMessageBoxCloser
+            Using frm As Form = CType(Activator.CreateInstance(tp), Form), closer As New MessageBoxCloser
                 Dim ctl As Func(Of String, Control) = Function(n) frm.Controls.Find(n, True)(0)
                 Dim wiz As Wizard = CType(ctl("WizardStep0"), Wizard)
                 wiz.NextTo(CType(ctl("WizardShareIssue"), WizardPage))
